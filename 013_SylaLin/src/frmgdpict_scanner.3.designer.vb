@@ -1,0 +1,54 @@
+Partial Class frmgdpict_scanner
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    Friend WithEvents RepositoryItemTrackBar7 As DevExpress.XtraEditors.Repository.RepositoryItemTrackBar
+    Friend WithEvents RepositoryItemTrackBar8 As DevExpress.XtraEditors.Repository.RepositoryItemTrackBar
+    Friend WithEvents rpgView As DevExpress.XtraBars.Ribbon.RibbonPageGroup
+    Friend WithEvents RepositoryItemRadioGroup1 As DevExpress.XtraEditors.Repository.RepositoryItemRadioGroup
+    Friend WithEvents RepositoryItemZoomTrackBar1 As DevExpress.XtraEditors.Repository.RepositoryItemZoomTrackBar
+    Friend WithEvents rpgRotate As DevExpress.XtraBars.Ribbon.RibbonPageGroup
+    Friend WithEvents tbtnRotateright As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents tbtnRotateleft As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents RepositoryItemSpinEdit1 As DevExpress.XtraEditors.Repository.RepositoryItemSpinEdit
+    Friend WithEvents RepositoryItemZoomTrackBar4 As DevExpress.XtraEditors.Repository.RepositoryItemZoomTrackBar
+    Friend WithEvents RepositoryItemZoomTrackBar3 As DevExpress.XtraEditors.Repository.RepositoryItemZoomTrackBar
+    Friend WithEvents BarEditItem7 As DevExpress.XtraBars.BarEditItem
+    Friend WithEvents RepositoryItemZoomTrackBar2 As DevExpress.XtraEditors.Repository.RepositoryItemZoomTrackBar
+    Friend WithEvents tbtnCut As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents tbtnCopy As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents tbtnPaste As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents tbtnDelPg As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents tbtnDeleteDoc As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents tbtnDeletetillend As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents PopupMenu2 As DevExpress.XtraBars.PopupMenu
+    Friend WithEvents BarEditItem8 As DevExpress.XtraBars.BarEditItem
+    Friend WithEvents RepositoryItemSpinEdit2 As DevExpress.XtraEditors.Repository.RepositoryItemSpinEdit
+    Friend WithEvents PopupMenu3 As DevExpress.XtraBars.PopupMenu
+    Friend WithEvents BarButtonItem7 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarButtonItem8 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents tbtnSplit As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents PopupMenu4 As DevExpress.XtraBars.PopupMenu
+    Friend WithEvents BarButtonItem11 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents rpgRescan As DevExpress.XtraBars.Ribbon.RibbonPageGroup
+    Public WithEvents rpgEdit As DevExpress.XtraBars.Ribbon.RibbonPageGroup
+    Friend WithEvents BarButtonItem12 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarButtonItem13 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarButtonItem14 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarButtonItem15 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents rpgDelete As DevExpress.XtraBars.Ribbon.RibbonPageGroup
+    Friend WithEvents tbtnPgViewDelPg As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents tbtnDespek As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents tbtnDeskew As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents tbtnCrop As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents tbtnBorderRemoval As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents tbtnDilate As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents tbtnErode As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents rpgImageCorr As DevExpress.XtraBars.Ribbon.RibbonPageGroup
+    Friend WithEvents tbtnRGB As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents tbtnBnW As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents tbtnGrayS As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents rpgColor As DevExpress.XtraBars.Ribbon.RibbonPageGroup
+    Friend WithEvents ttbarRed As DevExpress.XtraBars.BarEditItem
+    Friend WithEvents rptbred As DevExpress.XtraEditors.Repository.RepositoryItemTrackBar
+    Friend WithEvents ttbargreen As DevExpress.XtraBars.BarEditItem
+End Class

@@ -1,0 +1,13 @@
+Public Interface IEmailTemplateConfig
+    Property FromName As String
+    Property FromEmail As String
+    Property EmailTo As String
+    Property EmailCC As String
+    Property EmailBcc As String
+    Property Subject As String
+    Property EmailBody As String
+    ''' <summary>
+    ''' A list of paths, so one template can carry several attachments.
+    ''' </summary>
+    Property AttachmentFileNamePath As List(Of String)
+End Interface

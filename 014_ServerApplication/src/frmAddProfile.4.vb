@@ -1,0 +1,284 @@
+Imports DevExpress.Utils
+Imports DevExpress.XtraEditors
+Imports DevExpress.XtraEditors.Repository
+Imports GalbeRio.ModMain
+Partial Public Class frmAddProfile
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    ''' <summary>
+    ''' Binds the available grid to the first table of dsProperty and sets captions, widths and
+    ''' sorting; only PROPERTYNAME can be sorted by the user.
+    ''' </summary>
+    Private Sub AvailPropGrid_Setup()
+        Try
+            gdAvailProp.DataSource = dsProperty.Tables(0)
+            ' A VisibleIndex of -1 hides PROPERTYID and PROPERTYFLAG while keeping them in the
+            ' data source, so they can still be copied to the assigned list.
+            gvAvailProp.Columns("PROPERTYID").VisibleIndex = -1
+            gvAvailProp.Columns("PROPERTYFLAG").VisibleIndex = -1
+            gvAvailProp.Columns("PROPERTYNAME").Caption = My.Resources.Cap_Index
+            gvAvailProp.Columns("PROPERTYDESC").Caption = My.Resources.Cap_Desc
+            gvAvailProp.Columns("DATATYPE").Caption = My.Resources.Cap_Type
+            gvAvailProp.Columns("INHERITED").Caption = My.Resources.Field_inherited
+            gvAvailProp.Columns("INHERITED").ColumnEdit = chkInherited
+            gvAvailProp.Columns("PROPERTYNAME").Width = 100
+            gvAvailProp.Columns("PROPERTYDESC").Width = 130
+            gvAvailProp.Columns("DATATYPE").Width = 50
+            gvAvailProp.Columns("INHERITED").Width = 40
+            gvAvailProp.Columns("PROPERTYNAME").SortOrder = DevExpress.Data.ColumnSortOrder.Ascending
+            gvAvailProp.Columns("PROPERTYNAME").OptionsColumn.AllowMove = False
+            gvAvailProp.Columns("PROPERTYDESC").OptionsColumn.AllowMove = False
+            gvAvailProp.Columns("DATATYPE").OptionsColumn.AllowMove = False
+            gvAvailProp.Columns("PROPERTYNAME").OptionsColumn.AllowSort = DevExpress.Utils.DefaultBoolean.True
+            gvAvailProp.Columns("PROPERTYDESC").OptionsColumn.AllowSort = DevExpress.Utils.DefaultBoolean.[False]
+            gvAvailProp.Columns("DATATYPE").OptionsColumn.AllowSort = DevExpress.Utils.DefaultBoolean.[False]
+            gvAvailProp.Columns("INHERITED").OptionsColumn.AllowSort = DevExpress.Utils.DefaultBoolean.[False]
+            gvAvailProp.Columns("INHERITED").OptionsColumn.AllowMove = False
+            gvAvailProp.MoveFirst()
+            gvAvailProp.Columns("PROPERTYNAME").SortOrder = DevExpress.Data.ColumnSortOrder.Ascending
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If show_error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+    End Sub
+
+    Private Sub cmdAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAdd.Click
+        Try
+            AddProperty(0)
+            EnableDisableBtn()
+            gvAvailProp.MoveFirst()
+            gvAssgProp.MoveFirst()
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If show_error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A mode of 0 moves only the selected available rows to dtProp; any other value moves every
+    ''' available row. The parameter hides the field of the same name.
+    ''' </summary>
+    Private Sub AddProperty(ByVal intAddMode As Short)
+        Try
+
+            If intAddMode = 0 Then
+
+                If gvAvailProp.SelectedRowsCount > 0 Then
+                    intPropSelectRows = gvAvailProp.GetSelectedRows()
+                    For intLoop = 0 To gvAvailProp.SelectedRowsCount - 1
+                        drowProp = dtProp.NewRow()
+                        drowProp("PROPERTYID") = gvAvailProp.GetRowCellValue(intPropSelectRows(intLoop), "PROPERTYID")
+                        drowProp("PROPERTY NAME") = gvAvailProp.GetRowCellValue(intPropSelectRows(intLoop), "PROPERTYNAME")
+                        drowProp("DESCRIPTION") = gvAvailProp.GetRowCellValue(intPropSelectRows(intLoop), "PROPERTYDESC")
+                        drowProp("DATA TYPE") = gvAvailProp.GetRowCellValue(intPropSelectRows(intLoop), "DATATYPE")
+                        drowProp("INHERITED") = gvAvailProp.GetRowCellValue(intPropSelectRows(intLoop), "INHERITED")
+                        drowProp("PROPERTYFLAG") = gvAvailProp.GetRowCellValue(intPropSelectRows(intLoop), "PROPERTYFLAG")
+                        ' A newly assigned property starts not required, with a single space as
+                        ' default value and the first image of ImageService as its edit marker.
+                        drowProp("REQUIRED FIELD") = False
+                        drowProp("DEFAULT VALUE") = " "
+                        drowProp("EDITFIELD") = ImageService.Images(0)
+                        dtProp.Rows.Add(drowProp)
+                    Next
+                    ' Committing here marks the added rows as unchanged in dtProp.
+                    dtProp.AcceptChanges()
+
+                    ' Selected handles are deleted from highest to lowest, so removing one row
+                    ' does not shift the handles of rows still waiting to be deleted.
+                    For intDelLoop As Integer = intPropSelectRows.Length - 1 To 0 Step -1
+                        gvAvailProp.DeleteRow(intPropSelectRows(intDelLoop))
+                    Next
+
+                    gvAvailProp.RefreshData()
+                    gvAssgProp.RefreshData()
+                End If
+            Else
+                If gvAvailProp.DataRowCount > 0 Then
+                    For intLoop = 0 To gvAvailProp.DataRowCount - 1
+                        drowProp = dtProp.NewRow()
+                        drowProp("PROPERTYID") = gvAvailProp.GetRowCellValue(intLoop, "PROPERTYID")
+                        drowProp("PROPERTY NAME") = gvAvailProp.GetRowCellValue(intLoop, "PROPERTYNAME")
+                        drowProp("DESCRIPTION") = gvAvailProp.GetRowCellValue(intLoop, "PROPERTYDESC")
+                        drowProp("DATA TYPE") = gvAvailProp.GetRowCellValue(intLoop, "DATATYPE")
+                        drowProp("INHERITED") = gvAvailProp.GetRowCellValue(intLoop, "INHERITED")
+                        drowProp("PROPERTYFLAG") = gvAvailProp.GetRowCellValue(intLoop, "PROPERTYFLAG")
+                        drowProp("REQUIRED FIELD") = False
+                        drowProp("DEFAULT VALUE") = " "
+                        drowProp("EDITFIELD") = ImageService.Images(0)
+                        dtProp.Rows.Add(drowProp)
+                    Next
+
+                    ' VB evaluates the For bound once, so this runs RowCount times even though the
+                    ' grid shrinks, and each pass deletes whatever row is now first.
+                    For intLoop = 0 To gvAvailProp.RowCount - 1
+                        gvAvailProp.DeleteRow(0)
+                    Next
+                End If
+
+                gvAvailProp.RefreshData()
+                gvAssgProp.RefreshData()
+                gvAssgProp.MoveFirst()
+
+            End If
+
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If show_error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+    End Sub
+
+    Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
+        Try
+            ' DialogResult is set before closing so the caller sees the form as cancelled.
+            Me.DialogResult = Windows.Forms.DialogResult.Cancel
+            Me.Close()
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If show_error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+    End Sub
+
+    Private Sub cmdAddAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAddAll.Click
+        Try
+            AddProperty(1)
+            EnableDisableBtn()
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If show_error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+    End Sub
+
+    Private Sub cmdRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRemove.Click
+        Try
+            RemoveProperty(0)
+            gvAssgProp.MoveFirst()
+            gvAvailProp.MoveFirst()
+            EnableDisableBtn()
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If show_error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A mode of 0 moves the selected assigned rows back to the available list; any other value
+    ''' clears all assignments and their external rules.
+    ''' </summary>
+    Private Sub RemoveProperty(ByVal intRemoveMode As Short)
+        Try
+            If intRemoveMode = 0 Then
+
+                If gvAssgProp.SelectedRowsCount > 0 Then
+                    Dim proprowid As String = gvAssgProp.GetRowCellValue(gvAssgProp.FocusedRowHandle, gvAssgProp.Columns("PROPERTYID")).ToString()
+                    ' The focused row's PROPERTYID is matched against the FORMAT column of
+                    ' dtprofMap; any hit shows DP0004 and leaves both lists unchanged.
+                    Dim count As Integer = dtprofMap.Select("FORMAT LIKE '%" & proprowid & "%'").Count
+                    If count > 0 Then
+                        XtraMessageBox.Show(Message("DP0004"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                        Exit Sub
+                    End If
+
+                    Dim intSelRows() As Integer = gvAssgProp.GetSelectedRows()
+
+                    For intRowLoop As Integer = 0 To gvAssgProp.SelectedRowsCount - 1
+                        ' AddNewRow focuses the new row, so each SetRowCellValue on
+                        ' FocusedRowHandle fills that row. Values are read from the assigned grid
+                        ' before those rows are deleted below.
+                        gvAvailProp.AddNewRow()
+                        gvAvailProp.SetRowCellValue(gvAvailProp.FocusedRowHandle, "PROPERTYID", gvAssgProp.GetRowCellValue(intSelRows(intRowLoop), gvAssgProp.Columns("PROPERTYID")))
+                        gvAvailProp.SetRowCellValue(gvAvailProp.FocusedRowHandle, "PROPERTYNAME", gvAssgProp.GetRowCellValue(intSelRows(intRowLoop), gvAssgProp.Columns("PROPERTY NAME")))
+                        gvAvailProp.SetRowCellValue(gvAvailProp.FocusedRowHandle, "PROPERTYDESC", gvAssgProp.GetRowCellValue(intSelRows(intRowLoop), gvAssgProp.Columns("DESCRIPTION")))
+                        gvAvailProp.SetRowCellValue(gvAvailProp.FocusedRowHandle, "DATATYPE", gvAssgProp.GetRowCellValue(intSelRows(intRowLoop), gvAssgProp.Columns("DATA TYPE")))
+                        gvAvailProp.SetRowCellValue(gvAvailProp.FocusedRowHandle, "INHERITED", gvAssgProp.GetRowCellValue(intSelRows(intRowLoop), gvAssgProp.Columns("INHERITED")))
+                        gvAvailProp.SetRowCellValue(gvAvailProp.FocusedRowHandle, "PROPERTYFLAG", gvAssgProp.GetRowCellValue(intSelRows(intRowLoop), gvAssgProp.Columns("PROPERTYFLAG")))
+                    Next
+                    ' This reads the focused row, so it must run before the assigned rows are
+                    ' deleted below. Only the first matching rule row is removed and queued.
+                    Dim delete_extrule() As DataRow = dt_exttable.Select("PROPERTYIDS LIKE '%" & gvAssgProp.GetFocusedRowCellValue("PROPERTYID") & "%'")
+                    If delete_extrule.Length > 0 Then
+                        dt_exttable.Rows.Remove(delete_extrule(0))
+                        delete_ExtRules.Add(gvAssgProp.GetFocusedRowCellValue("EXTERNALID"))
+                    End If
+
+                    ' Deleting from the highest handle down keeps the remaining entries of
+                    ' intSelRows pointing at the right rows.
+                    For intRowLoop As Integer = intSelRows.Length - 1 To 0 Step -1
+                        gvAssgProp.DeleteRow(intSelRows(intRowLoop))
+                    Next
+
+                    dtProp.AcceptChanges()
+                    gvAssgProp.RefreshData()
+                End If
+            Else
+                If gvAssgProp.RowCount > 0 Then
+                    ' Remove-all is refused as a whole if any assigned property appears in a
+                    ' format; nothing is moved in that case.
+                    For Each drow As DataRow In dtProp.Rows
+                        Dim proprowid As String = drow("PROPERTYID").ToString()
+                        Dim count As Integer = dtprofMap.Select("FORMAT LIKE '%" & proprowid & "%'").Count
+                        If count > 0 Then
+                            XtraMessageBox.Show(Message("DP0005"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                            Exit Sub
+                        End If
+                    Next
+
+                    ' The bound is taken once and row 0 is removed each pass, which empties
+                    ' dt_exttable; each ID is queued before its row is removed so the deletion can
+                    ' be applied later.
+                    For intRowLoop As Integer = 0 To dt_exttable.Rows.Count - 1
+                        delete_ExtRules.Add(dt_exttable.Rows(0).Item("ID"))
+                        dt_exttable.Rows.Remove(dt_exttable.Rows(0))
+                    Next
+
+                    dtProp.Rows.Clear()
+                    gvAssgProp.RefreshData()
+                    dtProp.AcceptChanges()
+
+                    ' Instead of moving rows back, the available list is reloaded with every row
+                    ' of PROPERTIES, since no property stays assigned after this.
+                    Dim strProperties As String = "SELECT PROPERTYID,PROPERTYNAME,PROPERTYDESC,DATATYPE,INHERITED,PROPERTYFLAG FROM PROPERTIES"
+                    dsProperty = objDB.cmdDataset(strProperties)
+                    gdAvailProp.DataSource = dsProperty.Tables(0)
+                End If
+                gvAvailProp.RefreshData()
+                gvAssgProp.RefreshData()
+                gvAvailProp.MoveFirst()
+            End If
+
+
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If show_error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+    End Sub
+
+    Private Sub cmdRemoveAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRemoveAll.Click
+        Try
+            RemoveProperty(1)
+            EnableDisableBtn()
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If show_error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+    End Sub
+
+    Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
+        Save_Data()
+    End Sub
+End Class

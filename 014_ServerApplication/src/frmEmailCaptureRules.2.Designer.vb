@@ -1,0 +1,51 @@
+Partial Class frmEmailCaptureRules
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    Friend WithEvents tcCaptureRules As DevExpress.XtraTab.XtraTabControl
+    Friend WithEvents tpRuleConfig As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents tpEmailFilling As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents tpAttachFilling As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents pnlCaptureRules As DevExpress.XtraEditors.PanelControl
+    Friend WithEvents lblDesc As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblRuleName As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents grpCaptureRules As DevExpress.XtraEditors.GroupControl
+    Friend WithEvents btnDeleteRow As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnAddRow As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents gdCaptureRules As DevExpress.XtraGrid.GridControl
+    Friend WithEvents gvCapture As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents rdgRules As DevExpress.XtraEditors.RadioGroup
+    Friend WithEvents ckbCaptureAll As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents btnNext2 As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnPrevious As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents lblCapture As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents PictureEdit1 As DevExpress.XtraEditors.PictureEdit
+    Friend WithEvents GroupControl2 As DevExpress.XtraEditors.GroupControl
+    Friend WithEvents drpDynamicFields As DevExpress.XtraEditors.DropDownButton
+    Friend WithEvents lblEml As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents txtFilename As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents lblFileName As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents ckbEmailAppendTimeStamp As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents lblExampleFile As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents cmbDynamicFields As DevExpress.XtraEditors.ComboBoxEdit
+    Friend WithEvents pnlemailfiling As DevExpress.XtraEditors.PanelControl
+    Friend WithEvents LabelControl1 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents gdEmailFiling As DevExpress.XtraGrid.GridControl
+    Friend WithEvents gvEmail_filing As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents lkpEmailFiling As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents ckbEmbededEmail As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents cmbPDF As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents btnEmailPDF As DevExpress.XtraEditors.ButtonEdit
+    Friend WithEvents lblFiling As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents PictureEdit3 As DevExpress.XtraEditors.PictureEdit
+    Friend WithEvents PictureEdit6 As DevExpress.XtraEditors.PictureEdit
+    Friend WithEvents lblAtchFiling As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents grpEmailFilling As DevExpress.XtraEditors.GroupControl
+    Friend WithEvents drpAttachmentMenu As DevExpress.XtraEditors.DropDownButton
+    Friend WithEvents txtAttachmentName As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents lblAtchName As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents cmbDynamicAtch As DevExpress.XtraEditors.ComboBoxEdit
+    Friend WithEvents pnlattachmentfiling As DevExpress.XtraEditors.PanelControl
+    Friend WithEvents lblProfile As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents gdAttachmentFiling As DevExpress.XtraGrid.GridControl
+    Friend WithEvents gvAttachment_Filing As DevExpress.XtraGrid.Views.Grid.GridView
+End Class

@@ -1,0 +1,554 @@
+Imports System.Data.SqlClient
+Imports System.IO
+Imports System.Data.OleDb
+Imports DevExpress.XtraEditors
+Imports DevExpress.DXperience.Demos
+Imports DevExpress.XtraBars
+Imports DevExpress.XtraEditors.Controls
+Imports System.Threading
+Imports DevExpress
+Imports DevExpress.XtraEditors.Repository
+Imports DevExpress.XtraTreeList
+Imports DevExpress.XtraTreeList.Nodes
+Imports DevExpress.XtraTreeList.Columns
+Imports GalbeRio.ModMain
+Imports GalbeRio.MainModule
+Imports System.Security.Cryptography
+Imports System.Security.AccessControl
+Imports Microsoft.SqlServer.Management.Smo
+Imports Microsoft.SqlServer.Management.Common
+Imports System.ServiceProcess
+Imports DevExpress.XtraPrinting
+Imports MelraNexApp.MelraNexApp
+Imports System.Security.Principal
+Imports Microsoft.Win32.TaskScheduler
+Imports System.Net.Mail
+Imports DevExpress.XtraGrid.Columns
+Imports Winist = Microsoft.Win32
+Imports System.Net.Sockets
+Imports System.Net.NetworkInformation
+Imports System.Configuration
+Imports DevExpress.Utils
+Imports JalraVex
+
+Partial Public Class frmServer
+
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    Dim objopenvault As OpenVault.frmOpenvault
+    Dim strfilename, strFileId As String
+    Dim connWait As WaitDialogForm
+    Public preCollation As String
+    Public postCollation As String
+
+#Region "Audit Trail"
+
+    Private Sub filluser()
+        Dim dttblEvents As DataTable
+        Dim dttblUsers As New DataTable
+        Try
+            dttblEvents = New DataTable
+            dttblEvents.Columns.Add("EventName", Type.GetType("System.String")) 'Events Name
+            dttblEvents.Columns.Add("EventID", Type.GetType("System.Int32")) 'Events id
+
+            auditValues = {My.Resources.frmAudit_Events_Items1, My.Resources.frmAudit_Events_Items2, My.Resources.frmAudit_Events_Items3, My.Resources.frmAudit_Events_Items4,
+               My.Resources.frmAudit_Events_Items5, My.Resources.frmAudit_Events_Items6, My.Resources.frmAudit_Events_Items7, My.Resources.frmAudit_Events_Items8,
+               My.Resources.frmAudit_Events_Items9, My.Resources.frmAudit_Events_Items10, My.Resources.frmAudit_Events_Items11, My.Resources.frmAudit_Events_Items12,
+               My.Resources.frmAudit_Events_Items13, My.Resources.frmAudit_Events_Items14, My.Resources.frmAudit_Events_Items15, My.Resources.frmAudit_Events_Items16,
+               My.Resources.frmAudit_Events_Items17, My.Resources.frmAudit_Events_Items18, My.Resources.frmAudit_Events_Items19, My.Resources.frmAudit_Events_Items20,
+              My.Resources.frmAudit_Events_Items21, My.Resources.frmAudit_Events_Items22}
+
+            Dim dr As DataRow
+            Dim i As Integer = 1
+            For Each strAudit As String In auditValues
+                ' Position decides the ID: the first item gets EventID 2 and each later item one
+                ' more. Item 18 is skipped without a row, but i still advances, so items 19 to 22
+                ' keep IDs 20 to 23. Inserting or removing an entry in this list shifts every
+                ' later ID.
+                If i = 18 Then i += 1 : Continue For
+                dr = dttblEvents.NewRow()
+                dr("EventName") = strAudit
+                dr("EventID") = (i + 1)
+                dttblEvents.Rows.Add(dr)
+                i += 1
+            Next
+
+            ' Optional events use fixed IDs outside the 2 to 23 range. ShowShareLink adds 24, 25
+            ' is always added, ShowWorkFlow adds 26 to 28, ShowSharedSpace adds 29, Enterprise
+            ' adds 201 to 203, and Retention adds 124 to 135.
+            If ShowShareLink Then
+                dr = dttblEvents.NewRow()
+                dr("EventName") = My.Resources.frmAudit_Events_Items35
+                dr("EventID") = 24
+                dttblEvents.Rows.Add(dr)
+            End If
+
+            dr = dttblEvents.NewRow()
+            dr("EventName") = My.Resources.frmAudit_Events_Items36
+            dr("EventID") = 25
+            dttblEvents.Rows.Add(dr)
+
+            If ShowWorkFlow Then
+                ' Setting i to 25 makes the three workflow items 26, 27 and 28.
+                i = 25
+                auditValues = {My.Resources.frmAudit_Events_Items37, My.Resources.frmAudit_Events_Items38, My.Resources.frmAudit_Events_Items39}
+
+                For Each strAudit As String In auditValues
+                    dr = dttblEvents.NewRow()
+                    dr("EventName") = strAudit
+                    dr("EventID") = (i + 1)
+                    dttblEvents.Rows.Add(dr)
+                    i += 1
+                Next
+            End If
+
+            If ShowSharedSpace Then
+                dr = dttblEvents.NewRow()
+                dr("EventName") = My.Resources.frmAudit_Events_Items40
+                dr("EventID") = 29
+                dttblEvents.Rows.Add(dr)
+            End If
+
+            If blnEnterpriseEdition Then
+                i = 200
+                auditValues = {My.Resources.frmAudit_Events_Items41, My.Resources.frmAudit_Events_Items42, My.Resources.frmAudit_Events_Items43}
+
+                For Each strAudit As String In auditValues
+                    dr = dttblEvents.NewRow()
+                    dr("EventName") = strAudit
+                    dr("EventID") = (i + 1)
+                    dttblEvents.Rows.Add(dr)
+                    i += 1
+                Next
+            End If
+
+            If ShowRetetion Then
+                i = 123
+                auditValues = {My.Resources.frmAudit_Events_Items23, My.Resources.frmAudit_Events_Items24, My.Resources.frmAudit_Events_Items25, My.Resources.frmAudit_Events_Items26,
+               My.Resources.frmAudit_Events_Items27, My.Resources.frmAudit_Events_Items28, My.Resources.frmAudit_Events_Items29, My.Resources.frmAudit_Events_Items30,
+               My.Resources.frmAudit_Events_Items31, My.Resources.frmAudit_Events_Items32, My.Resources.frmAudit_Events_Items33, My.Resources.frmAudit_Events_Items34}
+
+
+                For Each strAudit As String In auditValues
+                    dr = dttblEvents.NewRow()
+                    dr("EventName") = strAudit
+                    dr("EventID") = (i + 1)
+                    dttblEvents.Rows.Add(dr)
+                    i += 1
+                Next
+            End If
+
+            Me.chkAudit.Properties.SeparatorChar = ";"c
+            Me.chkAudit.Properties.DataSource = dttblEvents
+            Me.chkAudit.Properties.DisplayMember = "EventName"
+            Me.chkAudit.Properties.ValueMember = "EventID"
+
+            dttblUsers = objDB.cmdDataTable("SELECT USERNAME,USERID+DELFLAG DELFLAG  FROM USERMASTER ORDER BY USERNAME")
+            ' Merge appends the external users after the internal ones. Each group is sorted by
+            ' name on its own, not the combined list.
+            dttblUsers.Merge(objDB.cmdDataTable("SELECT USERNAME,USERID+DELFLAG DELFLAG  FROM EXTERNALUSER ORDER BY USERNAME"))
+
+            Me.chkUser.Properties.DataSource = dttblUsers
+            Me.chkUser.Properties.DisplayMember = "USERNAME"
+            Me.chkUser.Properties.ValueMember = "DELFLAG"
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        Finally
+            dttblUsers.Dispose()
+        End Try
+    End Sub
+
+    Private Sub btnAuditBrowse_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAuditBrowse.Click
+        Try
+            objopenvault = New OpenVault.frmOpenvault(strUserId, "QSEARCH", "", False, "*.msg", "DV", False, OpenVault.frmOpenvault.OpenVaultCallFrom.frmQueueSearch)
+            If objopenvault.ShowDialog = Windows.Forms.DialogResult.OK Then
+                ' When the root node is chosen, strFileId stays empty and the root node name is
+                ' shown instead of a folder name.
+                If objopenvault.arrIDPath(0) = "DV" Then
+                    strfilename = openVaultMainNodeName
+                    strFileId = ""
+                    txtDocsLocation.Text = openVaultMainNodeName
+                Else
+                    strfilename = objopenvault.arrNamePath(0)
+                    strFileId = objopenvault.arrIDPath(0)
+                    txtDocsLocation.Text = strfilename
+                End If
+            End If
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+
+    ''' <summary>
+    ''' Event Performed on Click of Query Button
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub btnAuditQuery_Click(sender As System.Object, e As System.EventArgs) Handles btnAuditQuery.Click
+        Dim UserDate, AuditDate As DateTime
+        Dim lstAuditEvents As New ArrayList
+        Dim lstUsers As New ArrayList
+        Try
+            ' An empty date picker becomes Date.MinValue, which is passed on as an open bound. The
+            ' order check below runs only when both dates are set.
+            If dtpTrailFrom.EditValue = Nothing Then
+                UserDate = Date.MinValue
+            Else
+                UserDate = dtpTrailFrom.EditValue
+            End If
+            If dtpTrailto.EditValue = Nothing Then
+                AuditDate = Date.MinValue
+            Else
+                AuditDate = dtpTrailto.EditValue
+            End If
+
+            If Not (UserDate = Date.MinValue Or AuditDate = Date.MinValue) Then
+                ' On an inverted range, both pickers are reset to today and no query is run.
+                If dtpTrailFrom.DateTime > dtpTrailto.DateTime Then
+                    MessageBox.Show(Message("AT2"), strDVTitleServer, MessageBoxButtons.OK)
+                    dtpTrailto.DateTime = Date.Today
+                    dtpTrailFrom.DateTime = Date.Today
+                    Exit Sub
+                End If
+            End If
+
+            lstAuditEvents.Clear()
+            lstUsers.Clear()
+            Dim i As Integer
+
+            For i = 0 To chkAudit.Properties.Items.Count - 1
+                If chkAudit.Properties.Items.Item(i).CheckState = CheckState.Checked Then
+                    ' Events are passed by their EventID value, not by the text shown.
+                    lstAuditEvents.Add(CType(chkAudit.Properties.Items.Item(i), DevExpress.XtraEditors.Controls.ListBoxItem).Value)
+                End If
+            Next
+
+            For i = 0 To chkUser.Properties.Items.Count - 1
+                If chkUser.Properties.Items.Item(i).CheckState = CheckState.Checked Then
+                    lstUsers.Add(chkUser.Properties.Items.Item(i).ToString)
+                End If
+            Next
+
+            Dim objTrail As frmAuditNew = New frmAuditNew(UserDate, AuditDate, lstUsers, lstAuditEvents, strFileId)
+            objTrail.ShowDialog()
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+#End Region
+
+#Region "dataBase Change Option"
+    Private Sub btnDatabse_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDatabse.Click
+        Try
+            Dim objchangeDatabase As New frmDBChange
+            If objchangeDatabase.ShowDialog = Windows.Forms.DialogResult.OK Then
+
+                ' The values are read back from the registry after the dialog, so the new
+                ' connection uses whatever frmDBChange saved there. A missing key throws, and the
+                ' exception is logged below.
+                sqlInstanceName = CType(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("SQLInstanceName"), String)
+                DBName = CType(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("DBName"), String)
+                DVsa = CType(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("DVSBSa"), String)
+                DVsa = DecryptString(DVsa, "", False)
+                SApwd = CType(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("SAPwd"), String)
+                SApwd = DecryptString(SApwd, "", False)
+                txtDatabase.Text = sqlInstanceName & "\" & DBName
+
+                ' With this flag False, DefaultSetting hides the document location group.
+                blnSQLhandleByUS = False
+
+                connectionString = GetSQLConnectionStringBuilder(sqlInstanceName, "DVSBSA", DVsa, DBName, "True", "True", Nothing, Nothing, Nothing)
+                Threading.Thread.Sleep(1000)
+                objDB = New DBOperation.clsSQLDBOperation(connectionString)
+            End If
+            ' This runs on Cancel too, so the summary labels are always refreshed from the current
+            ' values.
+            Call DefaultSetting()
+            objchangeDatabase.Dispose()
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+#End Region
+
+#Region "Location Change"
+    Dim docsPath As String
+    Dim blnDocsExists As Boolean
+
+    ''' <summary>
+    ''' This event is performed After Click on Docs Location path
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub cmdRepLocation_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdRepLocation.Click
+        Try
+            Dim dlgfolder As New FolderBrowserDialog
+            preCollation = ""
+            postCollation = ""
+
+            blnDocsExists = False
+            sqlinstance = CType(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("SQLInstanceName"), String)
+            dbpswd = CType(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("SAPwd"), String)
+            databasename = CType(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("DBName"), String)
+            strdocs = CType(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("DocsLocation"), String)
+            sqlinstancebyus = CType(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("InstallDBbyUs"), Boolean)
+
+            Try
+                If dlgfolder.ShowDialog = Windows.Forms.DialogResult.OK Then
+                    docsPath = dlgfolder.SelectedPath
+
+                    ' FolderBrowserDialog returns a trailing "\" only for a drive root such as
+                    ' "D:\", so both branches build the same "<folder>\DVSB Data" path without
+                    ' doubling the separator.
+                    If docsPath.ToString.EndsWith("\") Then
+                        ' The move is refused if the target already holds a document folder (SE30)
+                        ' or is the current repository (SE18).
+                        If Directory.Exists(docsPath & "DVSB Data\" & documentFolderName) Then
+                            XtraMessageBox.Show(Message("SE30"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                            Exit Sub
+                        End If
+                        If strdocs = docsPath & "DVSB Data" Then
+                            XtraMessageBox.Show(Message("SE18"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                            Exit Sub
+                        End If
+                    Else
+                        If Directory.Exists(docsPath & "\DVSB Data\" & documentFolderName) Then
+                            XtraMessageBox.Show(Message("SE30"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                            Exit Sub
+                        End If
+                        If strdocs = docsPath & "\DVSB Data" Then
+                            XtraMessageBox.Show(Message("SE18"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                            Exit Sub
+                        End If
+                    End If
+
+                    If docsPath.ToString.Length > 52 Then
+                        txtDocsLocation1.RightToLeft = RightToLeft.Yes
+                    Else
+                        txtDocsLocation1.RightToLeft = RightToLeft.No
+                    End If
+                    ' UNC paths are rejected before GetDriveType, because its argument is the
+                    ' first two characters, which only form a drive such as "D:" for local paths.
+                    If docsPath.StartsWith("\\") Then
+                        XtraMessageBox.Show(Message("SE1"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        txtDocsLocation1.Text = ""
+                        Exit Sub
+                    End If
+                    Dim driveType As String
+                    driveType = GetDriveType(docsPath.Substring(0, 2))
+                    ' Only drive type codes "2" and "3" are accepted. Code "4" gets the same
+                    ' message as a UNC path, and any other code gets SE2.
+                    If driveType = "3" OrElse driveType = "2" Then
+                        If InStr(docsPath, "DVSB Data") > 0 Then
+                            ' Selecting a folder inside an existing "DVSB Data" folder cuts the
+                            ' path back to its parent. For example, "D:\Store\DVSB Data\x" becomes
+                            ' "D:\Store", and "D:\DVSB Data" becomes "D:", which the next lines
+                            ' turn back into "D:\".
+                            docsPath = docsPath.Substring(0, docsPath.IndexOf("DVSB Data") - 1)
+                            If docsPath.EndsWith(":") Then
+                                docsPath = docsPath & "\"
+                            End If
+                        End If
+
+                        txtDocsLocation1.Text = docsPath.Trim
+                        If docsPath.EndsWith("\") Then
+                            docsPath = txtDocsLocation1.Text.ToString() & "DVSB Data"
+                        Else
+                            docsPath = txtDocsLocation1.Text.ToString() & "\DVSB Data"
+                        End If
+
+                        Dim objdinfo As New DirectoryInfo(docsPath)
+                        If objdinfo.Exists Then
+                            blnDocsExists = True
+                        End If
+                    ElseIf driveType = "4" Then
+                        XtraMessageBox.Show(Message("SE1"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        txtDocsLocation1.Text = ""
+                        Exit Sub
+                    Else
+                        XtraMessageBox.Show(Message("SE2"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        txtDocsLocation1.Text = ""
+                        Exit Sub
+                    End If
+                Else
+                    Exit Sub
+                End If
+            Catch ex As Exception
+                WriteLogServer(ex.ToString)
+                If GalbeRio.ModMain.show_error Then MessageBox.Show(ex.ToString)
+                Exit Sub
+            End Try
+
+            Try
+                If txtDocsLocation1.Text.Trim = "" Then
+                    XtraMessageBox.Show(Message("SE21"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    Exit Sub
+                End If
+
+                ' The tempdb collation is read before the move, while objDB still points at the
+                ' current database, so it is available to changeColation afterwards. It is not
+                ' read when strConnectMode is 3.
+                If strConnectMode <> 3 Then preCollation = objDB.cmdExecuteScalar("SELECT DATABASEPROPERTYEX('tempdb', 'Collation') SQLCollation", False)
+
+                If txtDocsLocation1.Text.ToString.EndsWith("\") Then
+                    If strdocs = txtDocsLocation1.Text.Trim & "DVSB Data" Then
+                        XtraMessageBox.Show(Message("SE18"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        Exit Sub
+                    End If
+                Else
+                    If strdocs = txtDocsLocation1.Text.Trim & "\DVSB Data" Then
+                        XtraMessageBox.Show(Message("SE18"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        Exit Sub
+                    End If
+                End If
+
+                If txtDocsLocation1.Text.Trim = "" Then
+                    XtraMessageBox.Show(Message("SE21"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    Exit Sub
+                End If
+                connWait = New WaitDialogForm("", My.Resources.WaitDlgMsg2, New Size(275, 50), Me)
+                connWait.Show()
+                ' Both branches make the same call, and blnDocsExists is passed through unchanged.
+                If blnDocsExists = False Then
+                    moverepository(docsPath, blnDocsExists)
+                ElseIf blnDocsExists = True Then
+                    moverepository(docsPath, blnDocsExists)
+                End If
+                ' The flags read here are not assigned in this form. When blnDBExists is False, or
+                ' chkCopyEroor is False, the database is attached again from the old location
+                ' strdocs and the method leaves. Those paths never write DocsLocation to the
+                ' registry.
+                If blnDBExists = False Then
+                    ' Attach errors are swallowed so that the services are still started
+                    ' afterwards.
+                    Try
+                        Docsdbattach(strdocs)
+                    Catch ex As Exception
+                    End Try
+                    Start_Service(Service.All)
+                    If connWait IsNot Nothing Then connWait.Dispose()
+                    txtDocsLocation1.Text = ""
+                    Exit Sub
+                Else
+                    If chkCopyEroor = False Then
+                        Try
+                            Docsdbattach(strdocs)
+                        Catch ex As Exception
+                        End Try
+                        Start_Service(Service.All)
+                        If connWait IsNot Nothing Then connWait.Dispose()
+                        txtDocsLocation1.Text = ""
+                        Start_Service(Service.All)
+                        Exit Sub
+                    End If
+                End If
+                If blnMoverepositoryMessage Then
+                    ' DocsLocation in the registry changes only on this path, after the move has
+                    ' passed both checks above.
+                    Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("DocsLocation", docsPath)
+                    Start_Service(Service.All)
+                    connWait.Dispose()
+                    XtraMessageBox.Show(Message("ER10"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    If changeColation() = False Then
+                        WriteLogServer("ERROR WHILE CHANGE COLLATION")
+                    End If
+                Else
+                    Start_Service(Service.All)
+                    If connWait IsNot Nothing Then connWait.Dispose()
+                    txtDocsLocation1.Text = ""
+                End If
+
+            Catch ex As Exception
+                WriteLogServer(ex.ToString)
+                If GalbeRio.ModMain.show_error Then MessageBox.Show(ex.ToString)
+                ' Services are started here as well, so an exception during the move does not skip
+                ' the restart.
+                Start_Service(Service.All)
+                XtraMessageBox.Show(Message("ER2"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Finally
+                ' This Finally also runs on the Exit Sub paths inside this Try, so the wait dialog
+                ' is closed and Repository and RefreshIcon run after every outcome past the folder
+                ' checks.
+                If connWait IsNot Nothing Then connWait.Dispose()
+                Call Repository()
+                Call RefreshIcon()
+            End Try
+
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' This Function used to load Default setting which are 
+    ''' Location of Repositroy
+    ''' Database Server Name
+    ''' Database Instance Nam
+    ''' ''' </summary>
+    ''' <remarks></remarks>
+    Private Sub DefaultSetting()
+        Try
+            RepoLocation = CType(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("DocsLocation"), String)
+            txtDocsLocation1.Properties.ReadOnly = True
+            ' The stored location ends in "\DVSB Data", and only its parent is shown. For example,
+            ' "D:\Store\DVSB Data" is shown as "D:\Store". A value without "\" makes Substring
+            ' throw, and that is logged.
+            txtDocsLocation1.Text = RepoLocation.Substring(0, RepoLocation.LastIndexOf("\"))
+            lblP12.Text = sqlVersion()
+            ' "SERVER\INST" is split into server "SERVER" and instance "INST". A name without "\"
+            ' is shown as both server and instance.
+            If sqlInstanceName.Contains("\") Then
+                Dim Values As String() = sqlInstanceName.Split(New Char() {"\"c})
+                lblDatabaseServer_summary.Text = Values(0).ToString
+                lbldbInstaceName.Text = Values(1).ToString
+                lblDatabase_summary.Text = DBName
+            Else
+                lblDatabaseServer_summary.Text = sqlInstanceName
+                lbldbInstaceName.Text = sqlInstanceName
+                lblDatabase_summary.Text = DBName
+            End If
+            If blnSQLhandleByUS = False Then
+                ' The export group takes the hidden group's position so the layout leaves no gap.
+                gcDocLoc.Visible = False
+                gcExport.Location = gcDocLoc.Location
+            End If
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' This Function Used to Check Version of SQL server
+    ''' </summary>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Function sqlVersion() As String
+        Try
+            ' Returns only the text before the first "-" of @@VERSION. The result is empty when
+            ' the connection is closed or the query fails.
+            If objDB.sqlcon.State = ConnectionState.Open Then
+                Return CStr(objDB.cmdExecuteScalar("SELECT @@VERSION", False)).Split("-"c)(0)
+            Else
+                Return ""
+            End If
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+            Return ""
+        End Try
+
+    End Function
+
+
+#End Region
+
+End Class

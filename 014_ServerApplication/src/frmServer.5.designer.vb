@@ -1,0 +1,56 @@
+Partial Class frmServer
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    Friend WithEvents Label8 As Label
+    Friend WithEvents LabelControl8 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents txtVersion As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents LabelControl9 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents tpExtuser As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents PanelControl16 As DevExpress.XtraEditors.PanelControl
+    Friend WithEvents btnNewExtUser As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnExditExtUser As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnDelExtUser As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents gdExtUser As DevExpress.XtraGrid.GridControl
+    Friend WithEvents gvExtUser As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents btnRefreshUser As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents tpEmailCapture As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents pnlEmailCapture As DevExpress.XtraEditors.PanelControl
+    Friend WithEvents btnEmailDelete As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnEmailEdit As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnEmailSave As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents gdEmailCapture As DevExpress.XtraGrid.GridControl
+    Friend WithEvents GridView1 As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents GridView2 As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents gvEmailCapture As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents lblUserLoginExt As System.Windows.Forms.Label
+    Friend WithEvents lblExtUser As System.Windows.Forms.Label
+    Friend WithEvents lblInUseExt As System.Windows.Forms.Label
+    Friend WithEvents lblTotExtUser As System.Windows.Forms.Label
+    Friend WithEvents lblUserLoginRo As System.Windows.Forms.Label
+    Friend WithEvents lblRoUser As System.Windows.Forms.Label
+    Friend WithEvents lblInUseRo As System.Windows.Forms.Label
+    Friend WithEvents lblTotRoUser As System.Windows.Forms.Label
+    Friend WithEvents pnlExt As DevExpress.XtraEditors.PanelControl
+    Friend WithEvents PanelControl17 As DevExpress.XtraEditors.PanelControl
+    Friend WithEvents tpAutoEmailSetup As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents btnNewRule As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnEditRule As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnDeleteRule As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents gdEmailSetupConfig As DevExpress.XtraGrid.GridControl
+    Friend WithEvents gvAutoEmailConfig As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents GridView4 As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents GridView5 As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents tpProxySetting As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents tpWorkFlow As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents tpEmailLog As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents gdEmailLog As DevExpress.XtraGrid.GridControl
+    Friend WithEvents gvEmailLog As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents GridView6 As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents GridView7 As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents btnPurgeEmail As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents dtPurgeEmail As DevExpress.XtraEditors.DateEdit
+    Friend WithEvents tcEmailLog As DevExpress.XtraTab.XtraTabControl
+    Friend WithEvents tpDetails As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents tpError As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents lblDeleteEmailLog As DevExpress.XtraEditors.LabelControl
+End Class

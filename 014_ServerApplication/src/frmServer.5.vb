@@ -1,0 +1,478 @@
+Imports System.Net.Mail
+Imports System.ServiceProcess
+Imports System.Configuration.Install
+Imports DevExpress.XtraReports.UI
+Imports System.Security
+Imports DevExpress.Utils
+Imports DevExpress.XtraReports.Native
+Imports System.Data
+Imports System.Data.SqlClient
+Imports System.Drawing.Drawing2D
+Imports dvWorkflow
+Imports GalbeRio
+Imports DevExpress.XtraEditors
+Imports Microsoft.Win32
+Imports DevExpress.XtraCharts
+Imports Microsoft.SqlServer.Management.Smo
+Imports dvEForms
+Imports System.Drawing.Text
+Imports Microsoft.SqlServer.Management.Common
+Imports Microsoft.Win32.TaskScheduler
+Imports System.IO.Compression
+Imports DevExpress.XtraBars.Docking2010
+
+Partial Public Class frmServer
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    ''' <summary>
+    ''' Saves the OCRVerNot flag before the user answers the prompts, so choosing No or cancelling
+    ''' leaves the flag set. The delete runs only after both confirmations.
+    ''' </summary>
+    Private Sub ceOCRVer_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles ceOCRVer.CheckedChanged
+
+        Try
+            Dim rgkey As RegistryKey
+            rgkey = Registry.LocalMachine
+            Dim registrykey As RegistryKey
+            registrykey = rgkey.OpenSubKey("Software\Melranex\DVSB\Server", True)
+
+            If ceOCRVer.Checked Then
+                registrykey.SetValue("OCRVerNot", True)
+                If (XtraMessageBox.Show(Message("OCR1"), strDVTitleLongServer, MessageBoxButtons.YesNo, _
+                                               MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes) Then
+                    Dim frm As New frmWarningForm
+                    If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
+                        ' Runs with empty parameter lists, so the procedure acts on every row it
+                        ' targets, not just a selected document.
+                        objDB.storeProcedureNonQuery("OCRVERDELETE", New ArrayList, New ArrayList)
+                    End If
+                    frm.Dispose()
+                End If
+
+            ElseIf ceOCRVer.Checked = False Then
+                rgkey = Registry.LocalMachine
+                registrykey = rgkey.OpenSubKey("Software\Melranex\DVSB\Server", True)
+                registrykey.SetValue("OCRVerNot", False)
+            End If
+
+        Catch ecc As Exception
+            WriteLogServer(ecc.ToString)
+            If Show_Error = True Then
+                MessageBox.Show(ecc.ToString)
+            End If
+        End Try
+
+
+    End Sub
+
+    ''' <summary>
+    ''' Index 0, 1 and 2 are stored as the strings "1", "2" and "3". Display_OCR maps them back to
+    ''' these indexes, so both places must change together.
+    ''' </summary>
+    Private Sub rgOCRProcess_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles rgOCRProcess.SelectedIndexChanged
+
+        Try
+            Select Case rgOCRProcess.SelectedIndex
+                Case 0
+                    Dim rgkey As RegistryKey
+                    rgkey = Registry.LocalMachine
+                    Dim registrykey As RegistryKey
+                    registrykey = rgkey.OpenSubKey("Software\Melranex\DVSB\Server", True)
+                    registrykey.SetValue("OCRRunMode", "1")
+                Case 1
+                    Dim rgkey As RegistryKey
+                    rgkey = Registry.LocalMachine
+                    Dim registrykey As RegistryKey
+                    registrykey = rgkey.OpenSubKey("Software\Melranex\DVSB\Server", True)
+                    registrykey.SetValue("OCRRunMode", "2")
+
+                Case 2
+                    Dim rgkey As RegistryKey
+                    rgkey = Registry.LocalMachine
+                    Dim registrykey As RegistryKey
+                    registrykey = rgkey.OpenSubKey("Software\Melranex\DVSB\Server", True)
+                    registrykey.SetValue("OCRRunMode", "3")
+
+            End Select
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+
+    End Sub
+    Sub Display_OCR()
+        Try
+
+            Dim strStatus As String
+            strStatus = OCR_Status()
+
+
+            If strStatus = My.Resources.frmServer_OCR_status1 Then
+                Dim Days As String = CStr(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("Opcnt"))
+                Dim strgetdays As String = Days
+                Dim blnSuccess As Boolean = False
+                strgetdays = DecryptString(strgetdays, "", blnSuccess)
+                If Not strgetdays Is Nothing Then
+                    ' The decrypted Opcnt is subtracted from 100 for display, so "30" shows 70.
+                    ' Val turns a non-numeric result into 0, which shows 100.
+                    OCRStatus.Text = String.Format(My.Resources.frmServer_OCR_status4, (100 - Val(strgetdays)).ToString)
+                Else
+                    OCRStatus.Text = My.Resources.frmServer_OCR_status1
+                End If
+
+                OCRStatus.ForeColor = Color.Black
+
+            ElseIf strStatus = My.Resources.frmServer_OCR_status2 Then
+                ' Errors reading the setting are ignored. The label keeps its previous text but
+                ' still turns red.
+                Try
+                    Dim strver As String = objDB.cmdExecuteScalar("SELECT COMPANYNAME FROM SETTING", False)
+
+                    ' Any company name other than the trial resource shows the not-activated text.
+                    If Not strver = My.Resources.Melranex_Trial Then
+                        OCRStatus.Text = My.Resources.OCR_Not_Activate
+                    Else
+                        OCRStatus.Text = My.Resources.frmServer_OCR_status2
+                    End If
+                Catch ex As Exception
+
+                End Try
+
+
+                OCRStatus.ForeColor = Color.Red
+            ElseIf strStatus = My.Resources.frmServer_OCR_status3 Then
+                OCRStatus.Text = My.Resources.frmServer_OCR_status3
+                OCRStatus.ForeColor = Color.Green
+            End If
+
+            If Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRService") = False Then
+                rgOCRService.SelectedIndex = 1
+            ElseIf Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRService") = True Then
+                rgOCRService.SelectedIndex = 0
+            End If
+
+            ' Locked for the same reason, so loading does not run the ceOCRPDF change handler.
+            ceOCRPDF.Properties.LockEvents()
+            Try
+                ceOCRPDF.Checked = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRPDFImports")
+            Catch ex As Exception
+                'Just handle the exception in case not getting value from registry
+            End Try
+            ceOCRPDF.Properties.UnLockEvents()
+
+            ' Events are locked so loading the saved value does not raise CheckedChanged. That
+            ' handler would rewrite the registry and ask the OCR1 question, which could lead to
+            ' OCRVERDELETE.
+            ceOCRVer.Properties.LockEvents()
+            Try
+                ceOCRVer.Checked = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRVerNot")
+            Catch ex As Exception
+                'Just handle the exception in case not getting value from registry
+            End Try
+            ceOCRVer.Properties.UnLockEvents()
+
+            Dim paramNameArray As New ArrayList
+            Dim paramValueArray As New ArrayList
+            paramNameArray.Add("TYPE")
+            paramValueArray.Add(5)
+
+            Dim dsLags As DataSet = objDB.storeProcedureDataset("FILLOCRSUMMARY", paramNameArray, paramValueArray, "OCR", Nothing, Nothing, Nothing)
+
+
+            lblFileOCRed.Text = 0
+            lblPendingOCR.Text = 0
+            lblFailedOCR.Text = 0
+            lblNotmarkedOCR.Text = 0
+            lblTextBasedPDF.Text = 0
+
+            ' Several cases add to the text already in a label, so the labels are reset to 0
+            ' first. Example: OCRED 10, REOCR 3, SCANOCR 2 gives Files OCRed 10 and Pending 5.
+            For Each dr As DataRow In dsLags.Tables("OCR").Rows
+                If Not dr("NAME") Is DBNull.Value Then
+
+                    Select Case dr("NAME")
+                        Case "OCRED"
+                            lblFileOCRed.Text = dr("CNT")
+                        Case "IMPORTOCR"
+                            ' Depends on ceOCRPDF having been loaded above. Import rows count as
+                            ' pending when PDF imports are OCRed, and as not marked otherwise.
+                            If ceOCRPDF.Checked Then
+                                lblPendingOCR.Text = dr("CNT")
+                            Else
+                                lblNotmarkedOCR.Text = CInt(lblNotmarkedOCR.Text) + dr("CNT")
+                            End If
+                        Case "REOCR"
+                            lblPendingOCR.Text = CInt(lblPendingOCR.Text) + dr("CNT")
+                        Case "SCANOCR"
+                            lblPendingOCR.Text = CInt(lblPendingOCR.Text) + dr("CNT")
+                        Case "FAILURE"
+                            lblFailedOCR.Text = dr("CNT")
+                        Case "PROCESSING"
+                            lblFailedOCR.Text = CInt(lblFailedOCR.Text) + dr("CNT")
+                        Case "DONOTOCRSCAN"
+                            lblNotmarkedOCR.Text = dr("CNT")
+                        Case "DONOTOCRIMPORT"
+                            lblNotmarkedOCR.Text = CInt(lblNotmarkedOCR.Text) + dr("CNT")
+                        Case "TEXTBASED"
+                            lblTextBasedPDF.Text = dr("CNT")
+                    End Select
+                End If
+            Next
+
+
+            ' Runs after the counts are set, so each link sits 10 pixels right of its label's
+            ' current width and 3 pixels higher.
+            hleFileOCRed.Location = New Point(lblFileOCRed.Location.X + lblFileOCRed.Width + 10, lblFileOCRed.Location.Y - 3)
+            hlePendingOCR.Location = New Point(lblPendingOCR.Location.X + lblPendingOCR.Width + 10, lblPendingOCR.Location.Y - 3)
+            hleFailedOCR.Location = New Point(lblFailedOCR.Location.X + lblFailedOCR.Width + 10, lblFailedOCR.Location.Y - 3)
+            hleNotmarkedOCR.Location = New Point(lblNotmarkedOCR.Location.X + lblNotmarkedOCR.Width + 10, lblNotmarkedOCR.Location.Y - 3)
+            hleTextBase.Location = New Point(lblTextBasedPDF.Location.X + lblTextBasedPDF.Width + 10, lblTextBasedPDF.Location.Y - 3)
+
+            If Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRRunMode") = 1 Then
+                rgOCRProcess.SelectedIndex = 0
+            ElseIf Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRRunMode") = 2 Then
+                ' Times are stored as "HH:mm". Characters 0-1 are the hour and 3-4 the minute, so
+                ' "08:30" gives 8 and 30. Any other format throws and is logged.
+                Dim startTime As String = CStr(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRStart"))
+                Dim endTime As String = CStr(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCREnd"))
+
+                ' teTo holds OCRStart and teFrom holds OCREnd, matching their change handlers.
+                ' These assignments are not event-locked, so the handlers fire, write the same
+                ' times back and select index 1.
+                teTo.EditValue = New DateTime(Now.Year, Now.Month, Now.Day, CInt(startTime.Substring(0, 2)), CInt(startTime.Substring(3, 2)), 0, DateTimeKind.Local)
+                teFrom.EditValue = New DateTime(Now.Year, Now.Month, Now.Day, CInt(endTime.Substring(0, 2)), CInt(endTime.Substring(3, 2)), 0, DateTimeKind.Local)
+                rgOCRProcess.SelectedIndex = 1
+            ElseIf Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRRunMode") = 3 Then
+                spCPU.EditValue = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRCPU")
+                rgOCRProcess.SelectedIndex = 2
+            End If
+            chkTifftoPdf.Checked = Convert.ToBoolean(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("TifftoPdf"))
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+    End Sub
+
+    Private Sub teTo_EditValueChanged(sender As System.Object, e As System.EventArgs) Handles teTo.EditValueChanged
+        ' Editing a time selects the scheduled option. Through SelectedIndexChanged, that also
+        ' stores OCRRunMode "2".
+        If Not rgOCRProcess.SelectedIndex = 1 Then
+            rgOCRProcess.SelectedIndex = 1
+        End If
+        ' A cleared editor has no DateTime value, so nothing is written and the previous OCRStart
+        ' is kept.
+        If TypeOf teTo.EditValue Is DateTime Then
+            Dim rgkey As RegistryKey
+            rgkey = Registry.LocalMachine
+            Dim registrykey As RegistryKey
+            registrykey = rgkey.OpenSubKey("Software\Melranex\DVSB\Server", True)
+            registrykey.SetValue("OCRStart", Format(teTo.EditValue, "HH:mm"))
+
+        End If
+
+    End Sub
+    Private Sub teFrom_EditValueChanged(sender As System.Object, e As System.EventArgs) Handles teFrom.EditValueChanged
+        If Not rgOCRProcess.SelectedIndex = 1 Then
+            rgOCRProcess.SelectedIndex = 1
+        End If
+        ' As with teTo, a cleared editor leaves OCREnd unchanged.
+        If TypeOf teFrom.EditValue Is DateTime Then
+            Dim rgkey As RegistryKey
+            rgkey = Registry.LocalMachine
+            Dim registrykey As RegistryKey
+            registrykey = rgkey.OpenSubKey("Software\Melranex\DVSB\Server", True)
+            registrykey.SetValue("OCREnd", Format(teFrom.EditValue, "HH:mm"))
+
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Changing the CPU value selects option 2, which stores OCRRunMode "3". The value is written
+    ''' as the editor holds it.
+    ''' </summary>
+    Private Sub spCPU_EditValueChanged(sender As System.Object, e As System.EventArgs) Handles spCPU.EditValueChanged
+        If Not rgOCRProcess.SelectedIndex = 2 Then
+            rgOCRProcess.SelectedIndex = 2
+        End If
+        Dim rgkey As RegistryKey
+        rgkey = Registry.LocalMachine
+        Dim registrykey As RegistryKey
+        registrykey = rgkey.OpenSubKey("Software\Melranex\DVSB\Server", True)
+        registrykey.SetValue("OCRCPU", spCPU.EditValue)
+
+    End Sub
+    ''' <summary>
+    ''' Column names used below must match the SELECT list, or Columns.Item fails and the error is
+    ''' logged.
+    ''' </summary>
+    Private Function FillProfile()
+        Try
+            dsProfile = New DataSet
+            objDB.cmdDataset("SELECT PROFILEID,PROFILENAME,PROFILEDESC FROM PROFILE ORDER BY PROFILENAME", dsProfile, "PROFILE")
+            gdProfile.DataSource = dsProfile.Tables("PROFILE")
+            gvProfile.OptionsSelection.EnableAppearanceFocusedCell = False
+            gvProfile.OptionsView.ShowGroupPanel = False
+            gvProfile.OptionsView.ShowFooter = False
+            gvProfile.OptionsBehavior.Editable = False
+            gvProfile.OptionsView.ShowAutoFilterRow = False
+
+            ' Moves the ID column to the end of the visible columns.
+            gvProfile.Columns.Item("PROFILEID").VisibleIndex = 3
+            gvProfile.Columns.Item("PROFILENAME").Caption = My.Resources.Cap_Name
+            gvProfile.Columns.Item("PROFILEID").Caption = My.Resources.lkpProfile_Col1_Cap
+            gvProfile.Columns.Item("PROFILEDESC").Caption = My.Resources.Cap_Desc
+            gvProfile.Columns.Item("PROFILENAME").Width = 125
+            gvProfile.Columns.Item("PROFILEDESC").Width = 375
+            gvProfile.Columns.Item("PROFILENAME").SortOrder = DevExpress.Data.ColumnSortOrder.Ascending
+
+            gvProfile.Columns.Item("PROFILEDESC").OptionsColumn.AllowSort = DefaultBoolean.False
+            gvProfile.Columns.Item("PROFILENAME").OptionsColumn.AllowMove = False
+            gvProfile.Columns.Item("PROFILEDESC").OptionsColumn.AllowMove = False
+            gvProfile.Columns.Item("PROFILENAME").OptionsColumn.AllowEdit = False
+            gvProfile.Columns.Item("PROFILEDESC").OptionsColumn.AllowEdit = False
+
+            cmdAddProf.Focus()
+
+            If gvProfile.RowCount > 0 Then
+                cmdEditProf.Enabled = True
+                cmdDeleteProf.Enabled = True
+            Else
+                cmdEditProf.Enabled = False
+                cmdDeleteProf.Enabled = False
+            End If
+
+            ' This check runs after the row-count check and overrides its result. Edit and Delete
+            ' stay enabled only when a row is selected.
+            If gvProfile.SelectedRowsCount > 0 Then
+                gvProfile.MoveFirst()
+                cmdEditProf.Enabled = True
+                cmdDeleteProf.Enabled = True
+            Else
+                cmdEditProf.Enabled = False
+                cmdDeleteProf.Enabled = False
+            End If
+
+            dsProfile.Dispose()
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+    End Function
+
+    Private Function FillProperties()
+        Try
+            dsProperty = New DataSet()
+            objDB.cmdDataset("SELECT PROPERTYID,PROPERTYNAME,PROPERTYDESC,DATATYPE,PROPERTYFLAG FROM PROPERTIES", dsProperty, "PROPERTIES")
+            gdProperty.DataSource = dsProperty.Tables("PROPERTIES")
+
+            gvProperty.Columns.Item("PROPERTYID").VisibleIndex = 4
+            ' PROPERTYFLAG is loaded but hidden from the grid.
+            gvProperty.Columns.Item("PROPERTYFLAG").VisibleIndex = -1
+            gvProperty.Columns.Item("PROPERTYNAME").Caption = My.Resources.Cap_Name
+            gvProperty.Columns.Item("PROPERTYDESC").Caption = My.Resources.Cap_Desc
+            gvProperty.Columns.Item("DATATYPE").Caption = My.Resources.Cap_Type
+            gvProperty.Columns.Item("PROPERTYID").Caption = My.Resources.cap_propertyid
+
+            gvProperty.Columns.Item("PROPERTYNAME").Width = 128
+            gvProperty.Columns.Item("PROPERTYDESC").Width = 275
+            gvProperty.Columns.Item("DATATYPE").Width = 75
+            gvProperty.OptionsSelection.EnableAppearanceFocusedCell = False
+            gvProperty.OptionsBehavior.Editable = False
+            gvProperty.Columns.Item("PROPERTYNAME").SortOrder = DevExpress.Data.ColumnSortOrder.Ascending
+            gvProperty.Columns.Item("PROPERTYDESC").OptionsColumn.AllowSort = DefaultBoolean.False
+            gvProperty.Columns.Item("DATATYPE").OptionsColumn.AllowSort = DefaultBoolean.False
+            gvProperty.Columns.Item("PROPERTYNAME").OptionsColumn.AllowMove = False
+            gvProperty.Columns.Item("PROPERTYDESC").OptionsColumn.AllowMove = False
+            gvProperty.Columns.Item("DATATYPE").OptionsColumn.AllowMove = False
+
+
+            If gvProperty.RowCount > 0 Then
+                cmdEditProp.Enabled = True
+                cmdDelProp.Enabled = True
+            Else
+                cmdEditProp.Enabled = False
+                cmdDelProp.Enabled = False
+            End If
+
+            ' As for profiles, selection alone decides the final button state.
+            If gvProperty.SelectedRowsCount > 0 Then
+                gvProperty.MoveFirst()
+                cmdEditProp.Enabled = True
+                cmdDelProp.Enabled = True
+            Else
+                cmdEditProp.Enabled = False
+                cmdDelProp.Enabled = False
+            End If
+
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Creates controllers for the file server, OCR, jobs and alerts services by their service
+    ''' names.
+    ''' </summary>
+    Sub Refresh_Service()
+
+        docsFileServer = New ServiceController("MelranexFileServer")
+        docsOCRSB = New ServiceController("MelranexOCRSB")
+        docsMISC = New ServiceController("MelranexJobs")
+        docsAlert = New ServiceController("MelranexAlerts")
+        Try
+            docsFileServer.Refresh()
+            docsOCR.Refresh()
+            If blnSQLhandleByUS Then
+                ' The SQL Server service is refreshed only when this application manages the
+                ' instance. MSSQL$MELRANEX is the service name of the named instance MELRANEX.
+                docsSQL = New ServiceController("MSSQL$MELRANEX")
+                docsSQL.Refresh()
+            End If
+
+            ' An exception in any earlier refresh skips the ones that follow.
+            docsMISC.Refresh()
+            docsAlert.Refresh()
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+    End Sub
+
+
+    Sub MelranexRunning()
+
+        Try
+            ' The list includes this process, so an upper bound above 0 means at least two copies
+            ' are running.
+            Dim P() As Process = Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName)
+
+            If UBound(P) > 0 Then
+                ' Restores the first copy's window using the handle stored under the current
+                ' user's key. A show command of 1 displays it normally.
+                ShowWindow(Registry.CurrentUser.OpenSubKey("Software\Melranex", False).GetValue("MelranexHandle"), 1)
+                optimizeMemory()
+                ' End stops this second copy at once, without the usual form closing.
+                Dispose()
+                End
+            End If
+
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+    End Sub
+
+End Class

@@ -1,0 +1,59 @@
+Partial Class frmServer
+  Inherits DevExpress.XtraEditors.XtraForm
+
+  Friend WithEvents lblAttachments As DevExpress.XtraEditors.LabelControl
+  Friend WithEvents meError As DevExpress.XtraEditors.MemoEdit
+  Friend WithEvents GroupControl2 As DevExpress.XtraEditors.GroupControl
+  Friend WithEvents LabelControl10 As DevExpress.XtraEditors.LabelControl
+  Friend WithEvents imglstMain As DevExpress.Utils.ImageCollection
+  Friend WithEvents BarDockControl3 As DevExpress.XtraBars.BarDockControl
+  Friend WithEvents BarDockControl4 As DevExpress.XtraBars.BarDockControl
+  Friend WithEvents BarDockControl2 As DevExpress.XtraBars.BarDockControl
+  Friend WithEvents BarDockControl1 As DevExpress.XtraBars.BarDockControl
+  Friend WithEvents sbItemTotObj As DevExpress.XtraBars.BarStaticItem
+  Friend WithEvents sbItemSelectedObj As DevExpress.XtraBars.BarStaticItem
+  Friend WithEvents popRestore As DevExpress.XtraBars.BarButtonItem
+  Friend WithEvents popDelete As DevExpress.XtraBars.BarButtonItem
+  Friend WithEvents popEmptyReBin As DevExpress.XtraBars.BarButtonItem
+  Friend WithEvents BarButtonItem2 As DevExpress.XtraBars.BarButtonItem
+  Friend WithEvents BarButtonItem3 As DevExpress.XtraBars.BarButtonItem
+  Friend WithEvents btnXLSX As DevExpress.XtraBars.BarButtonItem
+  Friend WithEvents BarButtonItem4 As DevExpress.XtraBars.BarButtonItem
+  Friend WithEvents btnXML As DevExpress.XtraBars.BarButtonItem
+  Friend WithEvents btnReport As DevExpress.XtraBars.BarButtonItem
+  Friend WithEvents BarManager1 As DevExpress.XtraBars.BarManager
+  Friend WithEvents popupExporTo As DevExpress.XtraBars.PopupMenu
+  Friend WithEvents DvListExportas1 As dvListExportAs.dvListExportas
+  Friend WithEvents txtAttachments As DevExpress.XtraEditors.TextEdit
+  Friend WithEvents ctrShowHistory As dvWFHistory.dvWFHistory
+  Friend WithEvents PanelControl18 As DevExpress.XtraEditors.PanelControl
+  Friend WithEvents GroupControl3 As DevExpress.XtraEditors.GroupControl
+  Friend WithEvents LabelControl11 As DevExpress.XtraEditors.LabelControl
+  Friend WithEvents cmdDeactlivateKey As DevExpress.XtraEditors.SimpleButton
+  Friend WithEvents tpAdvancedImport As DevExpress.XtraTab.XtraTabPage
+  Friend WithEvents PanelControl19 As DevExpress.XtraEditors.PanelControl
+  Friend WithEvents btnNewAdvImp As DevExpress.XtraEditors.SimpleButton
+  Friend WithEvents btnDelAdvImp As DevExpress.XtraEditors.SimpleButton
+  Friend WithEvents btnEditAdvImp As DevExpress.XtraEditors.SimpleButton
+  Friend WithEvents gdAdvancedImport As DevExpress.XtraGrid.GridControl
+  Friend WithEvents gvAdvancedImport As DevExpress.XtraGrid.Views.Grid.GridView
+  Friend WithEvents pnlTiffPdf As DevExpress.XtraEditors.PanelControl
+  Friend WithEvents chkTifftoPdf As DevExpress.XtraEditors.CheckEdit
+  Friend WithEvents tpConcurrent As DevExpress.XtraTab.XtraTabPage
+  Friend WithEvents tpConcAllUser As DevExpress.XtraTab.XtraTabControl
+  Public WithEvents tcConcUsers As DevExpress.XtraTab.XtraTabPage
+  Friend WithEvents gdConcUser As DevExpress.XtraGrid.GridControl
+  Friend WithEvents gvConcUser As DevExpress.XtraGrid.Views.Grid.GridView
+  Friend WithEvents PanelControl21 As DevExpress.XtraEditors.PanelControl
+  Friend WithEvents btnConcNew As DevExpress.XtraEditors.SimpleButton
+  Friend WithEvents btnConcEdit As DevExpress.XtraEditors.SimpleButton
+  Friend WithEvents btnConcDelete As DevExpress.XtraEditors.SimpleButton
+  Friend WithEvents tpConcADUser As DevExpress.XtraTab.XtraTabPage
+  Friend WithEvents gdConcADUser As DevExpress.XtraGrid.GridControl
+  Friend WithEvents gvConcADUser As DevExpress.XtraGrid.Views.Grid.GridView
+  Friend WithEvents PanelControl22 As DevExpress.XtraEditors.PanelControl
+  Friend WithEvents btnConcActAdd As DevExpress.XtraEditors.SimpleButton
+  Friend WithEvents GroupControl4 As DevExpress.XtraEditors.GroupControl
+  Friend WithEvents btnGetRootCA As DevExpress.XtraEditors.SimpleButton
+
+End Class

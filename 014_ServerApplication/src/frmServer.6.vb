@@ -1,0 +1,401 @@
+Imports System.Data.SqlClient
+Imports DevExpress.XtraEditors
+Imports Microsoft.Win32
+Imports GalbeRio
+
+Partial Public Class frmServer
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    'Declare a System.ServiceProcess.ServiceController object.
+    Public docsFileServer As ServiceProcess.ServiceController
+    Public docsSQL As ServiceProcess.ServiceController
+    Public docsOCRSB As ServiceProcess.ServiceController
+    Private Declare Auto Function SetProcessWorkingSetSize Lib "kernel32.dll" (
+    ByVal procHandle As IntPtr, ByVal min As Int32, ByVal max As Int32) As Boolean
+
+    ''' <summary>
+    ''' Asks Windows to page out as much of this process's working set as it can. Pages come back on
+    ''' next use, so this lowers the memory shown for the process, not the memory it needs.
+    ''' </summary>
+    Public Sub optimizeMemory()
+        Try
+            ' Passing -1 for both min and max is the Win32 request to trim the working set rather
+            ' than to set new limits.
+            SetProcessWorkingSetSize(System.Diagnostics.Process.GetCurrentProcess.Handle, -1, -1)
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Shows the tray icon using image 0, the same image RefreshIcon uses when every watched
+    ''' service is up.
+    ''' </summary>
+    Private Sub showNotifyIcon()
+        Try
+            dvpNotifyIcon.Text = My.Resources.DVSB_ServerManager
+            ' GetHicon creates a new native icon handle on each call. RefreshIcon does the same
+            ' whenever it changes the icon.
+            dvpNotifyIcon.Icon = System.Drawing.Icon.FromHandle(New System.Drawing.Bitmap(imgFolder.Images(0)).GetHicon)
+            dvpNotifyIcon.Visible = True
+            ' Exit is enabled only after the icon is visible. If any step above throws, the Catch
+            ' skips this line and Exit keeps its previous state.
+            btnExit.Enabled = True
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+    End Sub
+
+    ' 26-04-2016
+    ' code optimization on refresh icon
+    Public Sub RefreshIcon()
+        ' Sets the Start/Stop/Restart commands, in the tray menu and on the buttons, and the tray
+        ' icon from the state of the watched services. A service counts as down when it is Stopped
+        ' or StopPending, and as up in any other state. There are three outcomes: none down, all
+        ' down, or some down.
+        Try
+            'Cached Services
+            Refresh_Service()
+            'blnSQLhandleByUS=False means Sql Service will be handle by Microsoft
+            If ShowEmailCapture = True Then
+                ' Four branches pick which services are watched. File server, MISC and OCR are
+                ' always watched. docsSQL is watched only when blnSQLhandleByUS is True, and
+                ' docsEmailCap only when ShowEmailCapture is True. A controller that is not
+                ' watched is never read in that mode.
+                If blnSQLhandleByUS = True Then
+                    ' Or and And here do not short-circuit, so every watched controller's Status
+                    ' is read, and each must be set before this runs. Status is the value cached
+                    ' in the ServiceController, so the result reflects its last refresh.
+                    If (docsFileServer.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsFileServer.Status = ServiceProcess.ServiceControllerStatus.StopPending) Or (docsMISC.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsMISC.Status = ServiceProcess.ServiceControllerStatus.StopPending) Or (docsOCRSB.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsOCRSB.Status = ServiceProcess.ServiceControllerStatus.StopPending) Or (docsSQL.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsSQL.Status = ServiceProcess.ServiceControllerStatus.StopPending) Or (docsEmailCap.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsEmailCap.Status = ServiceProcess.ServiceControllerStatus.StopPending) Then
+                        ' Reached only when at least one watched service is down. This test checks
+                        ' whether all of them are.
+                        If (docsFileServer.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsFileServer.Status = ServiceProcess.ServiceControllerStatus.StopPending) And (docsMISC.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsMISC.Status = ServiceProcess.ServiceControllerStatus.StopPending) And (docsOCRSB.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsOCRSB.Status = ServiceProcess.ServiceControllerStatus.StopPending) And (docsSQL.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsSQL.Status = ServiceProcess.ServiceControllerStatus.StopPending) And (docsEmailCap.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsEmailCap.Status = ServiceProcess.ServiceControllerStatus.StopPending) Then
+                            ' All down: only Start is enabled, and the tray shows image 53.
+                            popStartSer.Enabled = True
+                            popStopSer.Enabled = False
+                            popRestartSer.Enabled = False
+                            ' Image pairs used throughout are Start 38 enabled / 40 disabled, Stop
+                            ' 39 / 41, and Restart 42 / 71. Keep the menu and button indexes in
+                            ' step with the Enabled flags.
+                            popStopSer.ImageIndex = 41
+                            popStartSer.ImageIndex = 38
+                            popRestartSer.ImageIndex = 71
+                            btnStopAll.Enabled = False
+                            btnStartAll.Enabled = True
+                            btnRestartAll.Enabled = False
+                            btnStopAll.ImageIndex = 41
+                            btnStartAll.ImageIndex = 38
+                            btnRestartAll.ImageIndex = 71
+                            dvpNotifyIcon.Icon = System.Drawing.Icon.FromHandle(New System.Drawing.Bitmap(imgFolder.Images(53)).GetHicon)
+                        Else
+                            ' Some down, some up: all three commands are enabled and the tray icon
+                            ' is left unchanged, so it keeps the image from the last all-up or
+                            ' all-down refresh.
+                            popStartSer.Enabled = True
+                            popStopSer.Enabled = True
+                            popRestartSer.Enabled = True
+                            popStartSer.ImageIndex = 38
+                            popStopSer.ImageIndex = 39
+                            popRestartSer.ImageIndex = 42
+                            btnStopAll.Enabled = True
+                            btnStartAll.Enabled = True
+                            btnRestartAll.Enabled = True
+                            btnStartAll.ImageIndex = 38
+                            btnStopAll.ImageIndex = 39
+                            btnRestartAll.ImageIndex = 42
+                        End If
+                    Else
+                        ' None down: Start is disabled, Stop and Restart are enabled, and the tray
+                        ' shows image 0.
+                        popStartSer.Enabled = False
+                        popStopSer.Enabled = True
+                        popRestartSer.Enabled = True
+                        popStartSer.ImageIndex = 40
+                        popStopSer.ImageIndex = 39
+                        popRestartSer.ImageIndex = 42
+                        btnStartAll.Enabled = False
+                        btnStopAll.Enabled = True
+                        btnRestartAll.Enabled = True
+                        btnStartAll.ImageIndex = 40
+                        btnStopAll.ImageIndex = 39
+                        btnRestartAll.ImageIndex = 42
+                        dvpNotifyIcon.Icon = System.Drawing.Icon.FromHandle(New System.Drawing.Bitmap(imgFolder.Images(0)).GetHicon)
+                    End If
+                ElseIf (docsFileServer.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsFileServer.Status = ServiceProcess.ServiceControllerStatus.StopPending) Or (docsMISC.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsMISC.Status = ServiceProcess.ServiceControllerStatus.StopPending) Or (docsOCRSB.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsOCRSB.Status = ServiceProcess.ServiceControllerStatus.StopPending) Or (docsEmailCap.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsEmailCap.Status = ServiceProcess.ServiceControllerStatus.StopPending) Then
+                    If (docsFileServer.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsFileServer.Status = ServiceProcess.ServiceControllerStatus.StopPending) And (docsMISC.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsMISC.Status = ServiceProcess.ServiceControllerStatus.StopPending) And (docsOCRSB.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsOCRSB.Status = ServiceProcess.ServiceControllerStatus.StopPending) And (docsEmailCap.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsEmailCap.Status = ServiceProcess.ServiceControllerStatus.StopPending) Then
+                        ' Same three outcomes as above, with docsSQL not watched.
+                        popStartSer.Enabled = True
+                        popStopSer.Enabled = False
+                        popRestartSer.Enabled = False
+                        popStopSer.ImageIndex = 41
+                        popStartSer.ImageIndex = 38
+                        popRestartSer.ImageIndex = 71
+                        btnStopAll.Enabled = False
+                        btnStartAll.Enabled = True
+                        btnRestartAll.Enabled = False
+                        btnStopAll.ImageIndex = 41
+                        btnStartAll.ImageIndex = 38
+                        btnRestartAll.ImageIndex = 71
+                        dvpNotifyIcon.Icon = System.Drawing.Icon.FromHandle(New System.Drawing.Bitmap(imgFolder.Images(53)).GetHicon)
+                    Else
+                        popStartSer.Enabled = True
+                        popStopSer.Enabled = True
+                        popRestartSer.Enabled = True
+                        popStartSer.ImageIndex = 38
+                        popStopSer.ImageIndex = 39
+                        popRestartSer.ImageIndex = 42
+                        btnStopAll.Enabled = True
+                        btnStartAll.Enabled = True
+                        btnRestartAll.Enabled = True
+                        btnStartAll.ImageIndex = 38
+                        btnStopAll.ImageIndex = 39
+                        btnRestartAll.ImageIndex = 42
+                    End If
+                Else
+                    popStartSer.Enabled = False
+                    popStopSer.Enabled = True
+                    popRestartSer.Enabled = True
+                    popStartSer.ImageIndex = 40
+                    popStopSer.ImageIndex = 39
+                    popRestartSer.ImageIndex = 42
+                    btnStartAll.Enabled = False
+                    btnStopAll.Enabled = True
+                    btnRestartAll.Enabled = True
+                    btnStartAll.ImageIndex = 40
+                    btnStopAll.ImageIndex = 39
+                    btnRestartAll.ImageIndex = 42
+                    dvpNotifyIcon.Icon = System.Drawing.Icon.FromHandle(New System.Drawing.Bitmap(imgFolder.Images(0)).GetHicon)
+                End If
+
+            Else
+                ' Without email capture the same rules apply, with docsEmailCap left out.
+                If blnSQLhandleByUS = True Then
+                    If (docsFileServer.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsFileServer.Status = ServiceProcess.ServiceControllerStatus.StopPending) Or (docsMISC.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsMISC.Status = ServiceProcess.ServiceControllerStatus.StopPending) Or (docsOCRSB.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsOCRSB.Status = ServiceProcess.ServiceControllerStatus.StopPending) Or (docsSQL.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsSQL.Status = ServiceProcess.ServiceControllerStatus.StopPending) Then
+                        If (docsFileServer.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsFileServer.Status = ServiceProcess.ServiceControllerStatus.StopPending) And (docsMISC.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsMISC.Status = ServiceProcess.ServiceControllerStatus.StopPending) And (docsOCRSB.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsOCRSB.Status = ServiceProcess.ServiceControllerStatus.StopPending) And (docsSQL.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsSQL.Status = ServiceProcess.ServiceControllerStatus.StopPending) Then
+                            popStartSer.Enabled = True
+                            popStopSer.Enabled = False
+                            popRestartSer.Enabled = False
+                            popStopSer.ImageIndex = 41
+                            popStartSer.ImageIndex = 38
+                            popRestartSer.ImageIndex = 71
+                            btnStopAll.Enabled = False
+                            btnStartAll.Enabled = True
+                            btnRestartAll.Enabled = False
+                            btnStopAll.ImageIndex = 41
+                            btnStartAll.ImageIndex = 38
+                            btnRestartAll.ImageIndex = 71
+                            dvpNotifyIcon.Icon = System.Drawing.Icon.FromHandle(New System.Drawing.Bitmap(imgFolder.Images(53)).GetHicon)
+                        Else
+                            popStartSer.Enabled = True
+                            popStopSer.Enabled = True
+                            popRestartSer.Enabled = True
+                            popStartSer.ImageIndex = 38
+                            popStopSer.ImageIndex = 39
+                            popRestartSer.ImageIndex = 42
+                            btnStopAll.Enabled = True
+                            btnStartAll.Enabled = True
+                            btnRestartAll.Enabled = True
+                            btnStartAll.ImageIndex = 38
+                            btnStopAll.ImageIndex = 39
+                            btnRestartAll.ImageIndex = 42
+                        End If
+                    Else
+                        popStartSer.Enabled = False
+                        popStopSer.Enabled = True
+                        popRestartSer.Enabled = True
+                        popStartSer.ImageIndex = 40
+                        popStopSer.ImageIndex = 39
+                        popRestartSer.ImageIndex = 42
+                        btnStartAll.Enabled = False
+                        btnStopAll.Enabled = True
+                        btnRestartAll.Enabled = True
+                        btnStartAll.ImageIndex = 40
+                        btnStopAll.ImageIndex = 39
+                        btnRestartAll.ImageIndex = 42
+                        dvpNotifyIcon.Icon = System.Drawing.Icon.FromHandle(New System.Drawing.Bitmap(imgFolder.Images(0)).GetHicon)
+                    End If
+                Else
+                    ' Smallest set: only the file server, MISC and OCR decide the state.
+                    If (docsFileServer.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsFileServer.Status = ServiceProcess.ServiceControllerStatus.StopPending) Or (docsMISC.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsMISC.Status = ServiceProcess.ServiceControllerStatus.StopPending) Or (docsOCRSB.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsOCRSB.Status = ServiceProcess.ServiceControllerStatus.StopPending) Then
+                        If (docsFileServer.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsFileServer.Status = ServiceProcess.ServiceControllerStatus.StopPending) And (docsMISC.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsMISC.Status = ServiceProcess.ServiceControllerStatus.StopPending) And (docsOCRSB.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsOCRSB.Status = ServiceProcess.ServiceControllerStatus.StopPending) Then
+                            popStartSer.Enabled = True
+                            popStopSer.Enabled = False
+                            popRestartSer.Enabled = False
+                            popStopSer.ImageIndex = 41
+                            popStartSer.ImageIndex = 38
+                            popRestartSer.ImageIndex = 71
+                            btnStopAll.Enabled = False
+                            btnStartAll.Enabled = True
+                            btnRestartAll.Enabled = False
+                            btnStopAll.ImageIndex = 41
+                            btnStartAll.ImageIndex = 38
+                            btnRestartAll.ImageIndex = 71
+                            dvpNotifyIcon.Icon = System.Drawing.Icon.FromHandle(New System.Drawing.Bitmap(imgFolder.Images(53)).GetHicon)
+                        Else
+                            popStartSer.Enabled = True
+                            popStopSer.Enabled = True
+                            popRestartSer.Enabled = True
+                            popStartSer.ImageIndex = 38
+                            popStopSer.ImageIndex = 39
+                            popRestartSer.ImageIndex = 42
+                            btnStopAll.Enabled = True
+                            btnStartAll.Enabled = True
+                            btnRestartAll.Enabled = True
+                            btnStartAll.ImageIndex = 38
+                            btnStopAll.ImageIndex = 39
+                            btnRestartAll.ImageIndex = 42
+                        End If
+                    Else
+                        popStartSer.Enabled = False
+                        popStopSer.Enabled = True
+                        popRestartSer.Enabled = True
+                        popStartSer.ImageIndex = 40
+                        popStopSer.ImageIndex = 39
+                        popRestartSer.ImageIndex = 42
+                        btnStartAll.Enabled = False
+                        btnStopAll.Enabled = True
+                        btnRestartAll.Enabled = True
+                        btnStartAll.ImageIndex = 40
+                        btnStopAll.ImageIndex = 39
+                        btnRestartAll.ImageIndex = 42
+                        dvpNotifyIcon.Icon = System.Drawing.Icon.FromHandle(New System.Drawing.Bitmap(imgFolder.Images(0)).GetHicon)
+                    End If
+                End If
+            End If
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Starts the service on the focused grid row and updates that row's cells. Then it refreshes
+    ''' the commands, the tab state and the database object.
+    ''' </summary>
+    Private Sub btnStart_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnStart.Click
+        Try
+            WaitCursor()
+            ' A row already showing Running is skipped. With no focused row the cell value is
+            ' Nothing and ToString throws; the Catch logs it and the Finally still runs.
+            If gvServices.GetFocusedRowCellValue("Status").ToString() = My.Resources.ServiceStatus_Running Then
+                Exit Sub
+            End If
+            ' The cases below write rows by fixed handle: SERVER 0, OCR 1, MISC 2, ALERT 3, SQL 4,
+            ' EMAIL 5. Reordering the grid rows means changing these numbers too.
+            Select Case gvServices.GetFocusedRowCellValue("Tag").ToString()
+                Case "SERVER"
+                    Start_Service(Service.FileServer)
+                    ' The row is marked Running as soon as Start_Service returns, without reading
+                    ' the service's status back.
+                    gvServices.SetRowCellValue(0, "Status", My.Resources.ServiceStatus_Running)
+                    gvServices.SetRowCellValue(0, "Start", ImageService.Images(10))
+                    gvServices.SetRowCellValue(0, "Stopped", ImageService.Images(7))
+                Case "OCR"
+                    ' The database service is started before the OCR service. The MISC and EMAIL
+                    ' cases keep the same order.
+                    Start_Service(Service.SQL_Server)
+                    Start_Service(Service.OCRService)
+                    ' OpenSubKey returns Nothing when the key is missing, so this line throws
+                    ' unless the key exists. Opening it writable needs write access under HKLM.
+                    If Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRService") = False Then
+                        ' The value is stored as the string "True". Compared with False above, it
+                        ' no longer matches, so later starts skip this block.
+                        Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("OCRService", "True")
+                        ' Enable_OCRService runs only on the start that turns the flag on.
+                        Enable_OCRService()
+
+                    End If
+                    gvServices.SetRowCellValue(1, "Status", My.Resources.ServiceStatus_Running)
+                    gvServices.SetRowCellValue(1, "Start", ImageService.Images(10))
+                    gvServices.SetRowCellValue(1, "Stopped", ImageService.Images(7))
+                    gvServices.SetRowCellValue(3, "Status", My.Resources.ServiceStatus_Running)
+                    gvServices.SetRowCellValue(3, "Start", ImageService.Images(10))
+                    gvServices.SetRowCellValue(3, "Stopped", ImageService.Images(7))
+                Case "MISC"
+                    Start_Service(Service.SQL_Server)
+                    Start_Service(Service.Misc_Service)
+                    gvServices.SetRowCellValue(2, "Status", My.Resources.ServiceStatus_Running)
+                    gvServices.SetRowCellValue(2, "Start", ImageService.Images(10))
+                    gvServices.SetRowCellValue(2, "Stopped", ImageService.Images(7))
+                    gvServices.SetRowCellValue(3, "Status", My.Resources.ServiceStatus_Running)
+                    gvServices.SetRowCellValue(3, "Start", ImageService.Images(10))
+                    gvServices.SetRowCellValue(3, "Stopped", ImageService.Images(7))
+                Case "ALERT"
+                    Start_Service(Service.DocsAlert)
+                    gvServices.SetRowCellValue(3, "Status", My.Resources.ServiceStatus_Running)
+                    gvServices.SetRowCellValue(3, "Start", ImageService.Images(10))
+                    gvServices.SetRowCellValue(3, "Stopped", ImageService.Images(7))
+                Case "SQL"
+                    Start_Service(Service.SQL_Server)
+                    gvServices.SetRowCellValue(4, "Status", My.Resources.ServiceStatus_Running)
+                    gvServices.SetRowCellValue(4, "Start", ImageService.Images(10))
+                    gvServices.SetRowCellValue(4, "Stopped", ImageService.Images(7))
+                Case "EMAIL"
+                    Start_Service(Service.SQL_Server)
+                    Start_Service(Service.EmailCapture)
+                    gvServices.SetRowCellValue(5, "Status", My.Resources.ServiceStatus_Running)
+                    gvServices.SetRowCellValue(5, "Start", ImageService.Images(10))
+                    gvServices.SetRowCellValue(5, "Stopped", ImageService.Images(7))
+                Case Else
+                    Exit Sub
+            End Select
+            ' Runs after the row cells are set and before the tab changes, so the commands match
+            ' the new state.
+            RefreshIcon()
+            ' Mode 3 always passes False with "SERVER", whichever service was started.
+            If strConnectMode = 3 Then
+                showtab_change(False, "SERVER")
+            Else
+                If gvServices.GetFocusedRowCellValue("Tag").ToString() = "SERVER" Then
+                    ' Starting the file server enables its tab only if the SQL service is also
+                    ' running. Likewise, starting SQL enables its tab only if the file server is
+                    ' running.
+                    If chkServices("sqlservices") = True Then
+                        showtab_change(True, gvServices.GetFocusedRowCellValue("Tag").ToString()) '(fixed for DVSB-979 
+                    Else
+                        showtab_change(False, gvServices.GetFocusedRowCellValue("Tag").ToString())
+                    End If
+                ElseIf gvServices.GetFocusedRowCellValue("Tag").ToString() = "SQL" Then
+                    If chkServices("fileserver") = True Then
+                        showtab_change(True, gvServices.GetFocusedRowCellValue("Tag").ToString())
+                    Else
+                        showtab_change(False, gvServices.GetFocusedRowCellValue("Tag").ToString())
+                    End If
+                Else
+                    ' Any other service enables its tab only when both the SQL service and the
+                    ' file server are running. Otherwise the SERVER tab is passed with False.
+                    If chkServices("sqlservices") = False Or chkServices("fileserver") = False Then '(fixed for DVSB-979 )
+                        showtab_change(False, "SERVER")
+                    Else
+                        showtab_change(True, gvServices.GetFocusedRowCellValue("Tag").ToString())
+                    End If
+                End If
+            End If
+
+            service_status()
+            DefaultCursorSB()
+            ' objDB is rebuilt from connectionString only when every step above succeeds. A throw
+            ' leaves the previous objDB in place.
+            objDB = New DBOperation.clsSQLDBOperation(connectionString)
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        Finally
+            ' Runs on every exit, including the Exit Sub lines, so the next click needs a row
+            ' focused again.
+            gvServices.FocusedRowHandle = -1
+        End Try
+
+    End Sub
+
+End Class

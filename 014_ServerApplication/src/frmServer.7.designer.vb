@@ -1,0 +1,62 @@
+Partial Class frmServer
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    Friend WithEvents btnCopyJob As DevExpress.XtraEditors.SimpleButton
+
+    Friend WithEvents tpDigitalCert_Current As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents tpDigitalCert_Expired As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents gdDigCert_Current As DevExpress.XtraGrid.GridControl
+    Friend WithEvents gvDigCert_Current As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents btnnewcertificate As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnRevokeCert As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents gdDigCert_ExpRvk As DevExpress.XtraGrid.GridControl
+    Friend WithEvents gvDigCert_ExpRvk As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents tpDigitalCertificate As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents pnlDigitalCertificate As DevExpress.XtraEditors.PanelControl
+    Friend WithEvents hypAddcompca As DevExpress.XtraEditors.HyperLinkEdit
+    Friend WithEvents GroupControl5 As DevExpress.XtraEditors.GroupControl
+    Friend WithEvents LabelControl13 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents DvSingatureLog As dvWFHistory.dvWFHistory
+    Friend WithEvents LabelControl22 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents LabelControl21 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents LabelControl20 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents LabelControl15 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents LabelControl33 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents LabelControl35 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents LabelControl34 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents GroupControl7 As DevExpress.XtraEditors.GroupControl
+    Friend WithEvents GroupControl6 As DevExpress.XtraEditors.GroupControl
+    Friend WithEvents btnAddUserCert As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents hypViewCert As DevExpress.XtraEditors.HyperLinkEdit
+    Friend WithEvents LabelControl23 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblValidTill As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblStatus As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblEmail As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblIssuedto As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents LabelControl32 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lbldig_keys As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents LabelControl36 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblNoofcerts As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents txtDig_NoOfUsers As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents tpUserLog As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents btnOwnerReport As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents chkFileListOwner As DevExpress.XtraEditors.CheckedComboBoxEdit
+    Friend WithEvents lblOwnerwiseReport As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblConcUserCount As Label
+    Friend WithEvents lblConcUsers As Label
+    Friend WithEvents tpEForm As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents PanelControl20 As DevExpress.XtraEditors.PanelControl
+    Friend WithEvents btnDeleteEForm As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnEditEForm As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnAddEForm As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents gdEForms As DevExpress.XtraGrid.GridControl
+    Friend WithEvents gvEForms As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents GridView10 As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents GridView11 As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents spSplitCount As DevExpress.XtraEditors.SpinEdit
+    Friend WithEvents LabelControl37 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents spSchBackUp As DevExpress.XtraEditors.SpinEdit
+    Friend WithEvents LabelControl40 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents LabelControl38 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents LabelControl39 As DevExpress.XtraEditors.LabelControl
+End Class

@@ -1,0 +1,65 @@
+Partial Class frmServer
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    Friend WithEvents grpExportFileName As DevExpress.XtraEditors.GroupControl
+    Friend WithEvents chkExportFileName As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents LabelControl42 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents RadioGroup2 As DevExpress.XtraEditors.RadioGroup
+    Friend WithEvents CtlWFserver As dvWorkflow.ctlWorkflow
+    Friend WithEvents RepositoryItemCheckEdit1 As DevExpress.XtraEditors.Repository.RepositoryItemCheckEdit
+    Friend WithEvents AdConfigUserControl1 As DVUser.ADConfigUserControl
+    Friend WithEvents btnUserGroupListing As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents chkUserGroupList As DevExpress.XtraEditors.CheckedComboBoxEdit
+    Friend WithEvents lblGrpUserListing As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents EmailAlert1 As EmailSetup.EmailAlert
+    Friend WithEvents EmailSetup1 As EmailSetup.EmailSetup
+    Friend WithEvents tpUserDefaults As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents DvUserDefaults1 As dvUserDefaults.dvUserDefaults
+    Friend WithEvents lblNormalUserCntAns As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblNormalUserCnt As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblNormalADUserCntAns As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblNormalADUserCnt As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblExtUserCntAns As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblExtUserCnt As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblConcUserCntAns As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblConcUserCnt As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblConcADUserCntAns As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblConcADUserCnt As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblConnectedUserCntAns As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblConnectedUserCnt As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents dlUser As dvListExportAs.dvListExportas
+    Friend WithEvents dlADUser As dvListExportAs.dvListExportas
+    Friend WithEvents dlConcUser As dvListExportAs.dvListExportas
+    Friend WithEvents dlConcADUser As dvListExportAs.dvListExportas
+    Friend WithEvents dlExtUser As dvListExportAs.dvListExportas
+    Friend WithEvents dlGroup As dvListExportAs.dvListExportas
+    Friend WithEvents cmdActivate As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents lblUserLoginConc As System.Windows.Forms.Label
+    Friend WithEvents lblInUseCon As System.Windows.Forms.Label
+    Friend WithEvents dlConnectUser As dvListExportAs.dvListExportas
+    Friend WithEvents btnOCRrefresh As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents dlExpLicense As dvListExportAs.dvListExportas
+    Friend WithEvents tpLoginSettings As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents DvLoginAttempts1 As DVUser.dvLoginAttempts
+    Friend WithEvents PanelControl1 As DevExpress.XtraEditors.PanelControl
+    Friend WithEvents DvUserLog As DVUser.DVUserLog
+    Friend WithEvents meBody As DevExpress.XtraRichEdit.RichEditControl
+    Friend WithEvents grpDesktopInterface As DevExpress.XtraEditors.GroupControl
+    Friend WithEvents lblFolderStrucMsg As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents rdgSigningInterface As DevExpress.XtraEditors.RadioGroup
+    Friend WithEvents LabelControl6 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents LabelControl12 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents grpMSOfficeIntegration As DevExpress.XtraEditors.GroupControl
+    Friend WithEvents chkMsOfficeSaveLocal As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents chkMsofficeSaveOverride As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents tpArcDelPolicy As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents CtlArc As dvArchieveDeletePolicy.ctlArchive
+    Friend WithEvents GroupControl8 As DevExpress.XtraEditors.GroupControl
+    Friend WithEvents btnNewDataExport As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnEditDataExport As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents gdDataExport As DevExpress.XtraGrid.GridControl
+    Friend WithEvents gvDataExport As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents btnOpenTaskSchd As DevExpress.XtraEditors.SimpleButton
+
+End Class

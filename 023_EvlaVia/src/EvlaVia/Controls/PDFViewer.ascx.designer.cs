@@ -1,0 +1,7 @@
+namespace EvlaVia.Controls
+{
+    public partial class PDFViewer
+    {
+        protected global::System.Web.UI.HtmlControls.HtmlIframe ifrmPDFViewer;
+    }
+}

@@ -1,0 +1,7 @@
+namespace EvlaVia {
+
+    public partial class ModalUpdateProgress
+    {
+        protected global::System.Web.UI.ScriptManagerProxy ScriptManagerProxy1;
+    }
+}

@@ -1,0 +1,40 @@
+namespace EvlaVia
+{
+    public partial class ShareLink
+    {
+        protected global::System.Web.UI.HtmlControls.HtmlForm form1;
+        protected global::System.Web.UI.ScriptManager ScriptManager1;
+        protected global::DevExpress.Web.ASPxLoadingPanel.ASPxLoadingPanel lpShared;
+        protected global::DevExpress.Web.ASPxGlobalEvents.ASPxGlobalEvents ASPxGlobalEvents1;
+        protected global::DevExpress.Web.ASPxHiddenField.ASPxHiddenField xlsSize;
+        protected global::System.Web.UI.WebControls.HiddenField hdnshowdocviewer;
+        protected global::DevExpress.Web.ASPxEditors.ASPxLabel lblExpire;
+        protected global::DevExpress.Web.ASPxCallbackPanel.ASPxCallbackPanel callbackDocNotes;
+        protected global::DevExpress.Web.ASPxEditors.ASPxButton btnDownload;
+        protected global::DevExpress.Web.ASPxEditors.ASPxButton btnPreivew;
+        protected global::System.Web.UI.WebControls.Label Label1;
+        protected global::DevExpress.Web.ASPxEditors.ASPxButton btnExpPdf;
+        protected global::DevExpress.Web.ASPxEditors.ASPxButton btnExpXls;
+        protected global::DevExpress.Web.ASPxEditors.ASPxButton btnExpXlsx;
+        protected global::DevExpress.Web.ASPxEditors.ASPxButton btnExpRtf;
+        protected global::DevExpress.Web.ASPxEditors.ASPxButton btnExpCsv;
+        protected global::System.Web.UI.UpdatePanel UPMain;
+        protected global::DevExpress.Web.ASPxSplitter.ASPxSplitter ASPxSplitter1;
+        protected global::DevExpress.Web.ASPxGridView.ASPxGridView GrdMain;
+        protected global::System.Web.UI.WebControls.HiddenField hndFFID;
+        protected global::System.Web.UI.WebControls.HiddenField hdnUpdateFFID;
+        protected global::System.Web.UI.WebControls.HiddenField hndPassword;
+        protected global::DevExpress.Web.ASPxGridView.Export.ASPxGridViewExporter gvExport;
+        protected global::System.Web.UI.UpdatePanel UPMainPreview;
+        protected global::DevExpress.Web.ASPxCallbackPanel.ASPxCallbackPanel cbViewer;
+        protected global::DevExpress.Web.ASPxEditors.ASPxLabel ASPxLabel1;
+        protected global::DevExpress.Web.ASPxEditors.ASPxButton ASPxButton1;
+        protected global::EvlaVia.Controls.XLSViewer xlsviewer1;
+        protected global::EvlaVia.Controls.RTFViewer rtfviewer1;
+        protected global::EvlaVia.Controls.GDViewer gdviewer1;
+        protected global::EvlaVia.Controls.dvEmailReader dvemailreader1;
+        protected global::DevExpress.Web.ASPxPopupControl.ASPxPopupControl WinPromptPwd;
+        protected global::DevExpress.Web.ASPxPopupControl.PopupControlContentControl PopupControlContentControl3;
+        protected global::DevExpress.Web.ASPxPopupControl.ASPxPopupControl GeneralWindow;
+    }
+}

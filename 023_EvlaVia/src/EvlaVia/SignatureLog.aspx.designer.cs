@@ -1,0 +1,25 @@
+namespace EvlaVia
+{
+    public partial class SignatureLog
+    {
+        protected global::System.Web.UI.HtmlControls.HtmlForm form1;
+        protected global::System.Web.UI.ScriptManager ScriptManager1;
+        protected global::System.Web.UI.UpdatePanel UpSignLog;
+        protected global::DevExpress.Web.ASPxRoundPanel rpnlAuditTrail;
+        protected global::DevExpress.Web.PanelContent PanelContent1;
+        protected global::DevExpress.Web.ASPxCheckBox chkDate;
+        protected global::DevExpress.Web.ASPxLabel lblfromdate;
+        protected global::DevExpress.Web.ASPxDateEdit dtFromDate;
+        protected global::DevExpress.Web.ASPxLabel lbltodate;
+        protected global::DevExpress.Web.ASPxDateEdit dtToDate;
+        protected global::DevExpress.Web.ASPxLabel lblUserName;
+        protected global::DevExpress.Web.ASPxDropDownEdit chkUser;
+        protected global::DevExpress.Web.ASPxButton btnShowAuditTrail;
+        protected global::DevExpress.Web.ASPxRoundPanel rpnlGrdEvent;
+        protected global::DevExpress.Web.PanelContent pnlGridContent;
+        protected global::DevExpress.Web.ASPxGridView gvEvent;
+        protected global::DevExpress.Web.ASPxGridViewExporter exporter;
+        protected global::DevExpress.Web.ASPxMenu mnuExporter;
+        protected global::DevExpress.Web.ASPxButton btnClose;
+    }
+}

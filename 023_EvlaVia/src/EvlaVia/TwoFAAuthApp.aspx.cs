@@ -1,0 +1,69 @@
+using System;
+using System.Linq;
+using System.Web;
+using System.Web.UI;
+using System.Web.UI.WebControls;
+using EvlaVia.Classes;
+using DBOperation;
+using GalbeRio;
+using System.Data;
+using System.IO;
+using System.Drawing.Imaging;
+
+using System.Data.SqlClient;
+using DevExpress.BarCodes;
+using DevExpress.Drawing;
+using System.Drawing;
+using System.Text.RegularExpressions;
+
+namespace EvlaVia
+{
+    public partial class TwoFAAuthApp : System.Web.UI.Page
+    {
+        Guid obj;
+        string secret;
+        protected void Page_Load(object sender, EventArgs e)
+        {
+            try
+            {
+                this.Page.Header.DataBind();
+                if (!IsPostBack)
+                {
+                    obj = Guid.NewGuid();
+                    string sec = EvlaVia.Classes.TwoFA.Create2FASecret(obj.ToString());
+                    secret = sec.Substring(0, 16);
+                    string barc = EvlaVia.Classes.TwoFA.GenerateURI(secret);
+                    BarCode barCode = new BarCode();
+                    barCode.Symbology = Symbology.QRCode;
+                    barCode.CodeText = barc;
+                    barCode.BackColor = System.Drawing.Color.White;
+                    barCode.ForeColor = System.Drawing.Color.Black;
+                    barCode.RotationAngle = 0;
+                    barCode.CodeBinaryData = System.Text.Encoding.Default.GetBytes(barCode.CodeText);
+                    barCode.Options.QRCode.CompactionMode = QRCodeCompactionMode.Byte;
+                    barCode.Options.QRCode.ErrorLevel = QRCodeErrorLevel.H;
+                    barCode.Options.QRCode.ShowCodeText = false;
+                    barCode.DpiX = 72;
+                    barCode.DpiY = 72;
+                    barCode.Module=Convert.ToDouble(2);
+                    DXBitmap BmpImage = barCode.BarCodeImage; 
+
+                    System.IO.MemoryStream ms = new System.IO.MemoryStream();
+                    BmpImage.Save(ms, System.Drawing.Imaging.ImageFormat.Gif);
+                     byte[] byteImage = ms.ToArray();
+                    ImgQRPic.Value = byteImage;
+
+                    lblSecretCode1.Value = Regex.Replace(secret, ".{4}", "$0-").Substring(0,19);
+
+                    btnSave1.Disabled = true;
+                    if (HttpContext.Current.Session["TWOFAUSER"] == null)
+                    {
+                        TwoFA_Title.Style["display"] = "none";
+                        Maindiv.Style["height"] = "434px";
+                    }
+                }
+            }
+            catch (Exception Ex) { Common.Error_Display(Ex); }
+        }
+    }
+}

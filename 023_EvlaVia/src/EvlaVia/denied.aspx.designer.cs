@@ -1,0 +1,7 @@
+namespace EvlaVia
+{
+    public partial class denied
+    {
+        protected global::System.Web.UI.HtmlControls.HtmlForm form1;
+    }
+}

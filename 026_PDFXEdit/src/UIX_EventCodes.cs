@@ -1,0 +1,90 @@
+namespace PDFXEdit
+{
+// ===========================================================================
+// UIX_EventCodes
+
+    public enum UIX_EventCodes
+    {
+        /// <summary>
+        /// Codes start at 6456 and each later member adds one, so e_BeforeDestroy is 6457 and
+        /// e_Last is 6458. Inserting a member shifts every later value.
+        /// </summary>
+        e_First = 6456,
+        e_BeforeDestroy,
+        e_Last,
+        e_MouseEnter,
+        e_MouseExit,
+        e_MouseCaptureGained,
+        e_MouseCaptureLost,
+        e_InputFocusGained,
+        e_InputFocusLost,
+        e_PositionChanged,
+        e_StyleChanging,
+        e_StyleChanged,
+        e_Render,
+        e_PostRender,
+        e_HitTest,
+        e_ThemeChanged,
+        e_Visible,
+        e_Enabled,
+        e_VisibleCondition,
+        e_EnableCondition,
+        e_Command,
+        e_Scroll,
+        e_ScrollChanged,
+        e_GetScrollTarget,
+        e_Animation,
+        e_Timer,
+        e_Notify,
+        e_GetPopupSize,
+        e_GetSize,
+        e_ChildRemoved,
+        e_AllChildrenRemoved,
+        e_SetFont,
+        e_GetFont,
+        e_FontChanged,
+        e_InitDialog,
+        e_SpellCheckerChanged,
+        e_GetPaneMargins,
+        e_GetPaneThumbnail,
+        e_GetPaneSaveData,
+        e_GetObj,
+        e_GetTouchService,
+        e_Gesture,
+        e_TouchBegin,
+        e_TouchEnd,
+        e_LanguageChanged,
+        e_BeginModal,
+        e_ShowModal,
+        e_PreEndModal,
+        e_EndModal,
+        e_SetText,
+        e_GetText,
+        e_ContextHelp,
+        e_BeforeShowNestedModal,
+        e_ShowKeyboardCues,
+        e_Custom,
+        e_QueryDropTarget,
+        e_Zoom,
+        e_Rotate,
+        e_ShowFloats,
+        e_SelMenuItem,
+        e_PrintClient,
+        e_SetReadOnly,
+        e_Drop,
+        e_PostThemeChanged,
+        e_PreThemeChanged,
+        e_LazyUpdateWindow,
+        e_SafeChar,
+        e_GetModalPosition,
+        e_QueryUiaProvider,
+        e_QueryUiaPatternProvider,
+        e_QueryUiaPropertyValue,
+        e_UiaNavigate,
+        e_QueryUiaProviderFromPt,
+        /// <summary>
+        /// End marker; its value is one past e_QueryUiaProviderFromPt.
+        /// </summary>
+        _UIX_EventCodes_End_
+    }
+}

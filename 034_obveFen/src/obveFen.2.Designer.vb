@@ -1,0 +1,5 @@
+Partial Class obveFen
+    Inherits System.Windows.Forms.UserControl
+
+
+End Class

@@ -1,0 +1,4 @@
+Partial Class obveFen
+    Inherits System.Windows.Forms.UserControl
+
+End Class
