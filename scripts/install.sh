@@ -1,0 +1,10 @@
+#!/usr/bin/env bash
+# Installs what the suite needs to build, run and test on Debian (the README's install command).
+set -e
+pkgs="mono-complete libgdiplus xvfb xauth mono-xsp4"
+missing=""
+for p in $pkgs; do dpkg -s "$p" >/dev/null 2>&1 || missing="$missing $p"; done
+if [ -n "$missing" ]; then
+  apt-get update -qq
+  DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $missing
+fi
