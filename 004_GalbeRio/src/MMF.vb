@@ -161,6 +161,55 @@ Public Class SharedMMF
             If show_error Then MsgBox(ex.ToString)
         End Try
     End Sub
+
+    'Each field of MMFVariables and DVVariables stands for the user-settings tag of the same name (lowered).
+    'MMFVariables go to the client map, shared with the other client processes; DVVariables stay in this one.
+    Public Shared oDVVariables As DVVariables
+    Public Shared Sub LoadXMLToMMFVariables()
+        WriteObjectToMMF(LoadXMLToFields(New MMFVariables), MapMode.Client)
+    End Sub
+    Public Shared Sub LoadXMLToDVVariables()
+        oDVVariables = LoadXMLToFields(New DVVariables)
+    End Sub
+    Public Shared Sub LoadMMFVariablesToXML()
+        Dim objResult As Object = ReadObjectFromMMF(MapMode.Client)
+        If objResult IsNot Nothing Then LoadFieldsToXML(objResult)
+    End Sub
+    Public Shared Sub LoadDVVariablesToXML()
+        LoadFieldsToXML(oDVVariables)
+    End Sub
+    'ValueType, not Object: VB hands a boxed structure on As Object as a copy, and SetValue would fill the copy.
+    Private Shared Function LoadXMLToFields(ByVal objVar As ValueType) As ValueType
+        Try
+            For Each fi As Reflection.FieldInfo In objVar.GetType.GetFields
+                'Only tags the document holds are read; the others keep their empty value.
+                If XMLFlags.xmlUserSetting.GetElementsByTagName(fi.Name.ToLower(Cl)).Count > 0 Then
+                    Dim strValue As String = XMLFlags.getXml(fi.Name)
+                    If fi.FieldType Is GetType(Boolean) Then
+                        fi.SetValue(objVar, strValue.Equals("True", StringComparison.OrdinalIgnoreCase))
+                    Else
+                        fi.SetValue(objVar, strValue)
+                    End If
+                End If
+            Next
+        Catch ex As Exception
+            WriteLog(ex.ToString)
+            If show_error Then MsgBox(ex.ToString)
+        End Try
+        Return objVar
+    End Function
+    Private Shared Sub LoadFieldsToXML(ByVal objVar As Object)
+        Try
+            For Each fi As Reflection.FieldInfo In objVar.GetType.GetFields
+                'Only existing tags are written; an empty value leaves the tag empty for its default.
+                Dim xlist As Xml.XmlNodeList = XMLFlags.xmlUserSetting.GetElementsByTagName(fi.Name.ToLower(Cl))
+                If xlist.Count > 0 Then xlist.Item(0).InnerText = Convert.ToString(fi.GetValue(objVar))
+            Next
+        Catch ex As Exception
+            WriteLog(ex.ToString)
+            If show_error Then MsgBox(ex.ToString)
+        End Try
+    End Sub
 End Class
 
 Friend NotInheritable Class MyBinder

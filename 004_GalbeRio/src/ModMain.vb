@@ -424,7 +424,7 @@ Public Module ModMain
     Public Sub FillGDPictureSupoortedExtensions()
         Try
             arrExtension.Clear()
-            Dim arrTempExtension = New String() {"DCM", "TIFF", "TIF", "PDF", "GIF", "JPG", "JPEG", "JPE", "PNG", "WMF", "BMP", "WBMP", "ICO", "CUR", "JBG", "DDS", "KOA", "PCX", "PNM", "HDR", "JNG", "EXR", "DDS", "PPM", "SGI", "PBM", "PGM", "PFM", "XBM", "XMP", "IFF", "TGA", "J2K", ".JBIG2", "JP2", "JFIF", "JPE", "JB2"}
+            Dim arrTempExtension = New String() {"DCM", "TIFF", "TIF", "PDF", "GIF", "JPG", "JPEG", "JPE", "PNG", "WMF", "BMP", "WBMP", "ICO", "CUR", "JBG", "DDS", "KOA", "PCX", "PNM", "HDR", "JNG", "EXR", "DDS", "PPM", "SGI", "PBM", "PGM", "PFM", "XBM", "XMP", "IFF", "TGA", "J2K", "JBIG2", "JP2", "JFIF", "JPE", "JB2"}
             arrExtension.AddRange(arrTempExtension)
 
             arrRTFExtension.Clear()
@@ -468,7 +468,7 @@ Public Module ModMain
     Public Function ValidEmailAddress(ByVal email As String) As Boolean
         Try
             Dim expression As String
-            expression = "(([a-zA-Z0-9_\-\.]+)@((\[[0-9]{1,3}\.[0-9]{1,3}\.[0-9]{1,3}\.)|(([a-zA-Z0-9\-]+\.)+))([a-zA-Z]{2,4}|[0-9]{1,3})(\]?)(\s*(;|,)\s*|\s*$))*"
+            expression = "^(([a-zA-Z0-9_\-\.]+)@((\[[0-9]{1,3}\.[0-9]{1,3}\.[0-9]{1,3}\.)|(([a-zA-Z0-9\-]+\.)+))([a-zA-Z]{2,4}|[0-9]{1,3})(\]?)(\s*(;|,)\s*|\s*$))+"
             Return System.Text.RegularExpressions.Regex.Match(email.Trim, expression).Success
         Catch ex As Exception
             WriteLogError(LogLocation.Server, ex)
@@ -1010,7 +1010,7 @@ Public Module ModMain
         Try
             If Not File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\RODeleteSB.XML") Then
                 If Not Directory.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex") Then
-                    Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\MELRANEX")
+                    Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex")
                 End If
                 xmlWriteFirst("RODeleteSB", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\RODeleteSB.XML")
             End If
@@ -1023,7 +1023,7 @@ Public Module ModMain
         Try
             If File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\RODeleteSB.XML") Then
                 Dim files As New XmlDocument
-                files.Load(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\RODeleteSB.xml")
+                files.Load(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\RODeleteSB.XML")
                 Dim RootNode As XmlNode = files.DocumentElement
                 Dim filename As String
                 For i As Short = CType(RootNode.ChildNodes.Count - 1, Int16) To 0 Step -1
@@ -1044,7 +1044,7 @@ Public Module ModMain
                         WriteLog(ex.ToString)
                     End Try
                 Next
-                files.Save(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\RODeleteSB.xml")
+                files.Save(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\RODeleteSB.XML")
                 files = Nothing
             End If
         Catch ex As Exception

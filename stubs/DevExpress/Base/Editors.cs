@@ -1,0 +1,994 @@
+// Stand-in for DevExpress's WinForms library: the data editors (BaseEdit and its kinds) over Windows Forms controls.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Data;
+using System.Drawing;
+using System.Globalization;
+using System.Windows.Forms;
+using DevExpress.Utils;
+using DevExpress.XtraEditors.Controls;
+using DevExpress.XtraEditors.Repository;
+using ItemCheckEventArgs = DevExpress.XtraEditors.Controls.ItemCheckEventArgs;
+using ItemCheckEventHandler = DevExpress.XtraEditors.Controls.ItemCheckEventHandler;
+
+namespace DevExpress.XtraEditors
+{
+    public enum ImageLocation { Default, TopLeft, TopCenter, TopRight, MiddleLeft, MiddleCenter, MiddleRight, BottomLeft, BottomCenter, BottomRight }
+    public enum ImageAlignToText { None, LeftTop, LeftCenter, LeftBottom, RightTop, RightCenter, RightBottom, TopLeft, TopCenter, TopRight, BottomLeft, BottomCenter, BottomRight }
+    public enum PopupFilterMode { Default, StartsWith, Contains }
+    public enum PopupWidthMode { Default, ContentWidth, UseEditorWidth }
+
+    internal static class ListHelper
+    {
+        public static IList GetList(object ds)
+        {
+            if (ds == null) return null;
+            if (ds is DataSet set) return set.Tables.Count > 0 ? set.Tables[0].DefaultView : null;
+            if (ds is IListSource src) return src.GetList();
+            if (ds is IList l) return l;
+            if (ds is IEnumerable e) { var r = new ArrayList(); foreach (var o in e) r.Add(o); return r; }
+            return null;
+        }
+        public static PropertyDescriptorCollection Properties(object ds, IList l)
+        {
+            if (l is ITypedList t) return t.GetItemProperties(null);
+            return l.Count > 0 ? TypeDescriptor.GetProperties(l[0]) : new PropertyDescriptorCollection(null);
+        }
+        public static object Value(object row, string member)
+        {
+            if (row == null) return null;
+            if (string.IsNullOrEmpty(member)) return row;
+            if (row is DataRowView rv) return rv.Row.Table.Columns.Contains(member) ? rv[member] : null;
+            if (row is DataRow dr) return dr.Table.Columns.Contains(member) ? dr[member] : null;
+            var p = TypeDescriptor.GetProperties(row).Find(member, true);
+            return p?.GetValue(row);
+        }
+        public static bool Same(object a, object b)
+        {
+            if (a is DBNull) a = null; if (b is DBNull) b = null;
+            if (Equals(a, b)) return true;
+            if (a == null || b == null) return false;
+            return string.Equals(Convert.ToString(a, CultureInfo.InvariantCulture), Convert.ToString(b, CultureInfo.InvariantCulture));
+        }
+    }
+
+    public class BaseEdit : Control
+    {
+        readonly RepositoryItem properties;
+        object editValue;
+        public BaseEdit()
+        {
+            properties = CreateRepositoryItem();
+            properties.OwnerEdit = this;
+            properties.Loaded();
+            properties.Appearance.Changed += (s, e) => properties.Appearance.ApplyTo(this);
+            SetStyle(ControlStyles.Selectable, true);
+            Size = new Size(100, 20);
+        }
+        protected virtual RepositoryItem CreateRepositoryItem() => new RepositoryItem();
+        public RepositoryItem Properties => properties;
+        public virtual string EditorTypeName => properties.EditorTypeName;
+        public bool IsReady => IsHandleCreated || Parent != null;
+        DevExpress.XtraEditors.ViewInfo.BaseEditViewInfo viewInfo;
+        protected internal DevExpress.XtraEditors.ViewInfo.BaseEditViewInfo ViewInfo => viewInfo ?? (viewInfo = CreateViewInfo());
+        public virtual object EditValue { get => editValue; set => ChangeEditValue(value, false); }
+        public object OldEditValue { get; private set; }
+        public bool IsModified { get; set; }
+        public string ErrorText { get; set; } = "";
+        public Image ErrorImage { get; set; }
+        public ErrorIconAlignment ErrorIconAlignment { get; set; }
+        public string ToolTip { get; set; } = "";
+        public string ToolTipTitle { get; set; } = "";
+        public ToolTipIconType ToolTipIconType { get; set; }
+        public ToolTipController ToolTipController { get; set; }
+        public SuperToolTip SuperTip { get; set; }
+        public bool EnterMoveNextControl { get; set; }
+        public bool InplaceType { get; set; }
+        public BorderStyles BorderStyle { get => properties.BorderStyle; set => properties.BorderStyle = value; }
+        public bool ReadOnly { get => properties.ReadOnly; set => properties.ReadOnly = value; }
+        public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel => properties.LookAndFeel;
+        public virtual bool EditorContainsFocus => ContainsFocus;
+        public bool IsEditorActive => ContainsFocus;
+        public bool IsLoading => false;
+        public bool AllowHtmlTextInToolTip { get; set; }
+        public virtual string DisplayText => properties.GetDisplayText(editValue);
+        public override string Text { get => DisplayText; set => EditValue = value; }
+        public DevExpress.XtraEditors.ViewInfo.BaseEditViewInfo GetViewInfo() => CreateViewInfo();
+        protected virtual DevExpress.XtraEditors.ViewInfo.BaseEditViewInfo CreateViewInfo() => new DevExpress.XtraEditors.ViewInfo.BaseEditViewInfo(this) { EditValue = EditValue };
+        public DevExpress.Utils.Menu.IDXMenuManager MenuManager { get; set; }
+
+        protected internal bool ChangeEditValue(object value, bool fromUser)
+        {
+            if (ReferenceEquals(value, editValue) || (value != null && value.Equals(editValue) && value.GetType() == editValue?.GetType())) { UpdateDisplay(); return true; }
+            var e = new ChangingEventArgs(editValue, value);
+            OnEditValueChanging(e);
+            if (e.Cancel) { UpdateDisplay(); return false; }
+            OldEditValue = editValue; editValue = e.NewValue;
+            if (fromUser) { IsModified = true; properties.RaiseModified(this); }
+            UpdateDisplay();
+            properties.RaiseEditValueChanged(this);
+            base.OnTextChanged(EventArgs.Empty);
+            return true;
+        }
+        protected virtual void OnEditValueChanging(ChangingEventArgs e) => properties.RaiseEditValueChanging(this, e);
+        protected virtual void UpdateDisplay() { }
+        protected internal virtual void OnPropertiesChanged() { UpdateDisplay(); }
+        public virtual void Reset() => EditValue = null;
+        public virtual bool DoValidate() { var e = new CancelEventArgs(); OnValidating(e); return !e.Cancel; }
+        public virtual bool DoValidate(PopupCloseMode mode) => DoValidate();
+        public void SendKey(object message, KeyPressEventArgs e) => OnKeyPress(e);
+        public void SendMouse(MouseEventArgs e) { }
+        public virtual void SelectAll() { }
+        public void RefreshEditValue() => UpdateDisplay();
+        public void CancelUpdateEditValueOnEnter() { }
+        public void ForceClosePopup() { }
+        protected override void OnValidating(CancelEventArgs e) { base.OnValidating(e); properties.RaiseValidating(this, e); }
+        protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); FocusInner(); }
+        protected virtual void FocusInner() { }
+        protected override void OnEnter(EventArgs e) { base.OnEnter(e); properties.RaiseEnter(this); }
+        protected override void OnLeave(EventArgs e) { base.OnLeave(e); properties.RaiseLeave(this); }
+        protected override void OnClick(EventArgs e) { base.OnClick(e); properties.RaiseClick(this); }
+        protected override void OnDoubleClick(EventArgs e) { base.OnDoubleClick(e); properties.RaiseDoubleClick(this); }
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            base.OnKeyDown(e); properties.RaiseKeyDown(this, e);
+            if (!e.Handled && EnterMoveNextControl && e.KeyCode == Keys.Enter) { Parent?.SelectNextControl(this, true, true, true, true); e.Handled = true; }
+        }
+        protected override void OnKeyUp(KeyEventArgs e) { base.OnKeyUp(e); properties.RaiseKeyUp(this, e); }
+        protected override void OnKeyPress(KeyPressEventArgs e) { base.OnKeyPress(e); properties.RaiseKeyPress(this, e); }
+        protected override void OnMouseUp(MouseEventArgs e) { base.OnMouseUp(e); properties.RaiseMouseUp(this, e); }
+        protected override void OnMouseDown(MouseEventArgs e) { base.OnMouseDown(e); properties.RaiseMouseDown(this, e); }
+        protected void Forward(Control inner)
+        {
+            inner.KeyDown += (s, e) => OnKeyDown(e);
+            inner.KeyUp += (s, e) => OnKeyUp(e);
+            inner.KeyPress += (s, e) => OnKeyPress(e);
+            inner.MouseDown += (s, e) => OnMouseDown(e);
+            inner.MouseUp += (s, e) => OnMouseUp(e);
+            inner.MouseMove += (s, e) => OnMouseMove(e);
+            inner.MouseEnter += (s, e) => OnMouseEnter(e);
+            inner.MouseLeave += (s, e) => OnMouseLeave(e);
+            inner.Click += (s, e) => OnClick(e);
+            inner.DoubleClick += (s, e) => OnDoubleClick(e);
+        }
+
+        public event EventHandler EditValueChanged { add => properties.EditValueChanged += value; remove => properties.EditValueChanged -= value; }
+        public event ChangingEventHandler EditValueChanging { add => properties.EditValueChanging += value; remove => properties.EditValueChanging -= value; }
+        public event CustomDisplayTextEventHandler CustomDisplayText { add => properties.CustomDisplayText += value; remove => properties.CustomDisplayText -= value; }
+        public event ConvertEditValueEventHandler ParseEditValue { add => properties.ParseEditValue += value; remove => properties.ParseEditValue -= value; }
+        public event ConvertEditValueEventHandler FormatEditValue { add => properties.FormatEditValue += value; remove => properties.FormatEditValue -= value; }
+        public event EventHandler Modified { add => properties.Modified += value; remove => properties.Modified -= value; }
+        public event InvalidValueExceptionEventHandler InvalidValue;
+        internal void RaiseInvalidValue(InvalidValueExceptionEventArgs e) => InvalidValue?.Invoke(this, e);
+    }
+
+    public class TextEdit : BaseEdit
+    {
+        protected readonly TextBox box;
+        bool syncing;
+        public TextEdit()
+        {
+            box = CreateBox();
+            box.Dock = DockStyle.Fill; box.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
+            box.TextChanged += (s, e) => { if (!syncing) OnBoxTextChanged(); };
+            Forward(box);
+            Controls.Add(box);
+            OnPropertiesChanged();
+        }
+        protected virtual TextBox CreateBox() => new TextBox();
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemTextEdit();
+        public new RepositoryItemTextEdit Properties => (RepositoryItemTextEdit)base.Properties;
+        public TextBox MaskBox => box;
+        protected virtual void OnBoxTextChanged()
+        {
+            object v = box.Text;
+            v = Properties.RaiseParse(this, v);
+            ChangeEditValue(v, true);
+        }
+        protected override void UpdateDisplay()
+        {
+            var t = box.Focused && EditValue is string s ? s : DisplayText;
+            if (box.Text != t) { syncing = true; box.Text = t; syncing = false; }
+        }
+        protected internal override void OnPropertiesChanged()
+        {
+            if (box == null) return;
+            var p = Properties;
+            box.ReadOnly = p.ReadOnly;
+            box.MaxLength = p.MaxLength > 0 ? p.MaxLength : 32767;
+            box.PasswordChar = p.PasswordChar;
+            box.UseSystemPasswordChar = p.UseSystemPasswordChar;
+            box.CharacterCasing = p.CharacterCasing;
+            box.BorderStyle = p.BorderStyle == BorderStyles.NoBorder ? System.Windows.Forms.BorderStyle.None : System.Windows.Forms.BorderStyle.FixedSingle;
+            if (p.ContextMenuStrip != null) box.ContextMenuStrip = p.ContextMenuStrip;
+            UpdateDisplay();
+        }
+        protected override void FocusInner() { if (box.Visible) box.Focus(); }
+        protected override void OnBackColorChanged(EventArgs e) { base.OnBackColorChanged(e); box.BackColor = BackColor; }
+        protected override void OnForeColorChanged(EventArgs e) { base.OnForeColorChanged(e); box.ForeColor = ForeColor; }
+        protected override void OnFontChanged(EventArgs e) { base.OnFontChanged(e); box.Font = Font; }
+        public override bool EditorContainsFocus => box.Focused || base.EditorContainsFocus;
+        public int SelectionStart { get => box.SelectionStart; set => box.SelectionStart = value; }
+        public int SelectionLength { get => box.SelectionLength; set => box.SelectionLength = value; }
+        public string SelectedText { get => box.SelectedText; set => box.SelectedText = value; }
+        public override void SelectAll() => box.SelectAll();
+        public void Select(int start, int length) => box.Select(start, length);
+        public void DeselectAll() => box.DeselectAll();
+        public void Copy() => box.Copy();
+        public void Cut() => box.Cut();
+        public void Paste() => box.Paste();
+        public void Undo() => box.Undo();
+        public bool CanUndo => box.CanUndo;
+        public void ScrollToCaret() => box.ScrollToCaret();
+        public void AppendText(string text) => box.AppendText(text);
+        public int GetCharIndexFromPosition(Point p) => box.GetCharIndexFromPosition(p);
+        public Point GetPositionFromCharIndex(int i) => box.GetPositionFromCharIndex(i);
+        public new bool Focus() => box.Focus();
+    }
+
+    public class ButtonEdit : TextEdit
+    {
+        readonly List<Button> buttons = new List<Button>();
+        readonly Dictionary<EditorButton, Button> map = new Dictionary<EditorButton, Button>();
+        public ButtonEdit() { OnPropertiesChanged(); }
+        internal Rectangle ButtonBounds(EditorButton b) => map.TryGetValue(b, out var c) ? c.Bounds : Rectangle.Empty;
+        protected override DevExpress.XtraEditors.ViewInfo.BaseEditViewInfo CreateViewInfo() => new DevExpress.XtraEditors.ViewInfo.ButtonEditViewInfo(this) { EditValue = EditValue };
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemButtonEdit();
+        public new RepositoryItemButtonEdit Properties => (RepositoryItemButtonEdit)base.Properties;
+        protected internal override void OnPropertiesChanged()
+        {
+            base.OnPropertiesChanged();
+            if (buttons == null || box == null) return;
+            foreach (var b in buttons) { Controls.Remove(b); b.Dispose(); }
+            buttons.Clear(); map.Clear();
+            var p = Properties;
+            box.Visible = p.TextEditStyle != TextEditStyles.HideTextEditor;
+            if (p.TextEditStyle == TextEditStyles.DisableTextEditor) box.ReadOnly = true;
+            for (int i = p.Buttons.Count - 1; i >= 0; i--)
+            {
+                var eb = p.Buttons[i];
+                if (!eb.Visible) continue;
+                var img = eb.ImageOptions.Image;
+                var b = new Button { Dock = eb.IsLeft ? DockStyle.Left : DockStyle.Right, Width = eb.Width > 0 ? eb.Width : (img != null ? img.Width + 6 : Math.Max(18, TextRenderer.MeasureText(eb.Glyph(), Font).Width + 8)),
+                    Text = img != null ? "" : eb.Glyph(), Image = img, Enabled = eb.Enabled, TabStop = false, FlatStyle = FlatStyle.Flat, Margin = Padding.Empty, Padding = Padding.Empty };
+                b.FlatAppearance.BorderSize = 1;
+                b.Click += (s, e) => PerformClick(eb);
+                buttons.Add(b); map[eb] = b; Controls.Add(b);
+            }
+            if (box.Visible) box.BringToFront();
+        }
+        public void PerformClick(EditorButton button)
+        {
+            if (button == null || !Enabled) return;
+            var e = new ButtonPressedEventArgs(button);
+            Properties.RaiseButtonPressed(this, e);
+            OnButtonClick(e);
+        }
+        protected virtual void OnButtonClick(ButtonPressedEventArgs e) => Properties.RaiseButtonClick(this, e);
+        public event ButtonPressedEventHandler ButtonClick { add => Properties.ButtonClick += value; remove => Properties.ButtonClick -= value; }
+        public event ButtonPressedEventHandler ButtonPressed { add => Properties.ButtonPressed += value; remove => Properties.ButtonPressed -= value; }
+    }
+
+    public abstract class PopupBaseEdit : ButtonEdit, DevExpress.Utils.Win.IPopupControl
+    {
+        Popup.PopupBaseForm form;
+        protected PopupBaseEdit()
+        {
+            box.Click += (s, e) => { if (Properties.TextEditStyle != TextEditStyles.Standard && Properties.ShowDropDown != ShowDropDown.Never && !Properties.ReadOnly) ShowPopup(); };
+            box.KeyDown += (s, e) => { if ((e.Alt && e.KeyCode == Keys.Down) || e.KeyCode == Keys.F4) { ShowPopup(); e.Handled = true; } };
+        }
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemPopupBase();
+        public new RepositoryItemPopupBase Properties => (RepositoryItemPopupBase)base.Properties;
+        public bool IsPopupOpen => form != null && form.Visible;
+        public Control PopupWindow => form;
+        protected abstract Control CreatePopupContent();
+        protected virtual Popup.PopupBaseForm CreatePopupForm() => new Popup.PopupBaseForm(this);
+        protected internal virtual object PopupResult() => EditValue;
+        protected internal virtual bool AcceptOnOutsideClick => false;
+        protected override void OnButtonClick(ButtonPressedEventArgs e)
+        {
+            base.OnButtonClick(e);
+            var k = e.Button.Kind;
+            if (e.Button.Index == 0 && (k == ButtonPredefines.Combo || k == ButtonPredefines.DropDown || k == ButtonPredefines.Down) && !Properties.ReadOnly)
+            { if (IsPopupOpen) ClosePopup(); else ShowPopup(); }
+        }
+        public virtual void ShowPopup()
+        {
+            if (IsPopupOpen || !Properties.RaiseQueryPopUp(this)) return;
+            var content = CreatePopupContent();
+            if (content == null) return;
+            form = CreatePopupForm();
+            form.ClientSize = content.Size;
+            content.Dock = DockStyle.Fill;
+            form.Controls.Add(content);
+            form.Location = PointToScreen(new Point(0, Height));
+            form.Show(FindForm());
+            content.Focus();
+            Properties.RaisePopup(this);
+        }
+        public void ClosePopup() => ClosePopup(PopupCloseMode.Normal);
+        protected internal void ClosePopup(PopupCloseMode mode)
+        {
+            if (!IsPopupOpen) return;
+            var accept = mode != PopupCloseMode.Cancel;
+            var e = new CloseUpEventArgs(accept ? PopupResult() : EditValue, accept, mode);
+            Properties.RaiseCloseUp(this, e);
+            var f = form; form = null;
+            f.Hide(); f.Controls.Clear(); f.Dispose();
+            if (e.AcceptValue) ChangeEditValue(e.Value, true);
+            Properties.RaiseClosed(this, new ClosedEventArgs(mode));
+            FocusInner();
+        }
+        public void CancelPopup() => ClosePopup(PopupCloseMode.Cancel);
+        public event CancelEventHandler QueryPopUp { add => Properties.QueryPopUp += value; remove => Properties.QueryPopUp -= value; }
+        public event EventHandler Popup { add => Properties.Popup += value; remove => Properties.Popup -= value; }
+        public event CloseUpEventHandler CloseUp { add => Properties.CloseUp += value; remove => Properties.CloseUp -= value; }
+        public event ClosedEventHandler Closed { add => Properties.Closed += value; remove => Properties.Closed -= value; }
+        public event CancelEventHandler QueryCloseUp { add => Properties.QueryCloseUp += value; remove => Properties.QueryCloseUp -= value; }
+        protected ListBox MakeList(IList items, int selected, int rows)
+        {
+            var lb = new ListBox { BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle, IntegralHeight = false, Font = Font };
+            foreach (var i in items) lb.Items.Add(i ?? "");
+            lb.Width = Math.Max(Width, Properties.PopupFormSize.Width);
+            lb.Height = Math.Max(lb.ItemHeight * Math.Min(Math.Max(items.Count, 1), rows) + 4, Properties.PopupFormSize.Height);
+            if (selected >= 0 && selected < lb.Items.Count) lb.SelectedIndex = selected;
+            lb.MouseClick += (s, e) => { if (lb.IndexFromPoint(e.Location) >= 0) ClosePopup(); };
+            lb.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) ClosePopup(); };
+            return lb;
+        }
+    }
+
+    public class ComboBoxEdit : PopupBaseEdit
+    {
+        ListBox list;
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemComboBox();
+        public new RepositoryItemComboBox Properties => (RepositoryItemComboBox)base.Properties;
+        protected virtual IList ItemList => Properties.Items;
+        protected virtual object ItemValue(int i) => ItemList[i];
+        public virtual int SelectedIndex
+        {
+            get { var l = ItemList; for (int i = 0; i < l.Count; i++) if (ListHelper.Same(ItemValue(i), EditValue)) return i; return -1; }
+            set { var l = ItemList; var old = SelectedIndex; ChangeEditValue(value >= 0 && value < l.Count ? ItemValue(value) : null, false); if (old != SelectedIndex) RaiseSelected(); }
+        }
+        public object SelectedItem { get { var i = SelectedIndex; return i < 0 ? null : ItemList[i]; } set => SelectedIndex = ItemList.IndexOf(value); }
+        protected virtual void RaiseSelected() => Properties.RaiseSelectedIndexChanged(this);
+        protected override Control CreatePopupContent() => list = MakeList(ItemList, SelectedIndex, Properties.DropDownRows);
+        protected internal override object PopupResult() => list != null && list.SelectedIndex >= 0 ? ItemValue(list.SelectedIndex) : EditValue;
+        protected override void OnBoxTextChanged()
+        {
+            if (Properties.TextEditStyle != TextEditStyles.Standard) return;
+            var old = SelectedIndex; base.OnBoxTextChanged(); if (old != SelectedIndex) RaiseSelected();
+        }
+        public override object EditValue
+        {
+            get => base.EditValue;
+            set { var old = SelectedIndex; base.EditValue = value; if (old != SelectedIndex) RaiseSelected(); }
+        }
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            base.OnKeyDown(e);
+            if (e.Handled || IsPopupOpen || Properties.ReadOnly) return;
+            var n = ItemList.Count;
+            if (e.KeyCode == Keys.Down && !e.Alt && SelectedIndex < n - 1) { SelectedIndex++; e.Handled = true; }
+            else if (e.KeyCode == Keys.Up && SelectedIndex > 0) { SelectedIndex--; e.Handled = true; }
+        }
+        public event EventHandler SelectedIndexChanged { add => Properties.SelectedIndexChanged += value; remove => Properties.SelectedIndexChanged -= value; }
+        public event EventHandler SelectedValueChanged { add => Properties.SelectedValueChanged += value; remove => Properties.SelectedValueChanged -= value; }
+    }
+
+    public class MRUEdit : ComboBoxEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemMRUEdit();
+        public new RepositoryItemMRUEdit Properties => (RepositoryItemMRUEdit)base.Properties;
+    }
+
+    public class ImageComboBoxEdit : ComboBoxEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemImageComboBox();
+        public new RepositoryItemImageComboBox Properties => (RepositoryItemImageComboBox)base.Properties;
+        protected override IList ItemList => Properties.Items;
+        protected override object ItemValue(int i) => Properties.Items[i].Value;
+        public object Value { get => EditValue; set => EditValue = value; }
+    }
+
+    public class FontEdit : ComboBoxEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() { var p = new RepositoryItemFontEdit(); foreach (var f in FontFamily.Families) p.Items.Add(f.Name); return p; }
+        public new RepositoryItemFontEdit Properties => (RepositoryItemFontEdit)base.Properties;
+    }
+
+    public class LookUpEditBase : PopupBaseEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemLookUpEditBase();
+        public new RepositoryItemLookUpEditBase Properties => (RepositoryItemLookUpEditBase)base.Properties;
+        protected override Control CreatePopupContent() => null;
+        public object GetSelectedDataRow() => Properties.GetDataSourceRowByKeyValue(EditValue);
+        public int ItemIndex { get => Properties.GetIndexByKeyValue(EditValue); set => ChangeEditValue(value < 0 ? null : Properties.GetDataSourceValue(Properties.ValueMember, value), false); }
+        public string AutoSearchText { get; set; } = "";
+        protected override void OnBoxTextChanged()
+        {
+            if (Properties.TextEditStyle != TextEditStyles.Standard || !box.Focused) return;
+            AutoSearchText = box.Text;
+            CheckAutoSearchText(false);
+        }
+        protected virtual void CheckAutoSearchText(bool emptyAutoSearchText) { if (emptyAutoSearchText) AutoSearchText = ""; }
+        protected virtual int FindItem(string text, int startIndex)
+        {
+            var l = Properties.List; if (l == null || text == null) return -1;
+            for (int i = Math.Max(0, startIndex); i < l.Count; i++) if (Convert.ToString(ListHelper.Value(l[i], Properties.DisplayMember)).StartsWith(text, StringComparison.CurrentCultureIgnoreCase)) return i;
+            return -1;
+        }
+        protected override void OnLeave(EventArgs e) { AcceptText(); base.OnLeave(e); }
+        protected override void OnValidating(CancelEventArgs e) { AcceptText(); base.OnValidating(e); }
+        void AcceptText()
+        {
+            if (Properties.TextEditStyle != TextEditStyles.Standard || Properties.ReadOnly || box.Text == DisplayText) return;
+            var t = box.Text;
+            if (t.Length == 0) { ChangeEditValue(null, true); return; }
+            var key = Properties.GetKeyValueByDisplayValue(t);
+            if (key == null) { var i = FindItem(t, 0); if (i >= 0 && Convert.ToString(ListHelper.Value(Properties.List[i], Properties.DisplayMember)).Equals(t, StringComparison.CurrentCultureIgnoreCase)) key = Properties.GetDataSourceValue(Properties.ValueMember, i); }
+            if (key == null && Properties.RaiseProcessNewValue(this, new ProcessNewValueEventArgs(t))) key = Properties.GetKeyValueByDisplayValue(t);
+            if (key != null) ChangeEditValue(key, true); else UpdateDisplay();
+        }
+        public event ProcessNewValueEventHandler ProcessNewValue { add => Properties.ProcessNewValue += value; remove => Properties.ProcessNewValue -= value; }
+    }
+
+    public class LookUpEdit : LookUpEditBase
+    {
+        ListView view;
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemLookUpEdit();
+        public new RepositoryItemLookUpEdit Properties => (RepositoryItemLookUpEdit)base.Properties;
+        protected override Popup.PopupBaseForm CreatePopupForm() => new Popup.PopupLookUpEditForm(this);
+        public object GetColumnValue(string fieldName) => ListHelper.Value(GetSelectedDataRow(), fieldName);
+        public object GetColumnValue(LookUpColumnInfo column) => GetColumnValue(column.FieldName);
+        public event EventHandler ListChanged { add => Properties.ListChanged += value; remove => Properties.ListChanged -= value; }
+        protected override Control CreatePopupContent()
+        {
+            var p = Properties; var l = p.List ?? new ArrayList();
+            var cols = new List<string>(); var caps = new List<string>();
+            foreach (var c in p.Columns) if (c.Visible) { cols.Add(c.FieldName); caps.Add(c.Caption); }
+            if (cols.Count == 0) { cols.Add(p.DisplayMember); caps.Add(p.DisplayMember); }
+            view = new ListView { View = View.Details, FullRowSelect = true, HideSelection = false, MultiSelect = false, GridLines = p.ShowLines,
+                HeaderStyle = p.ShowHeader ? ColumnHeaderStyle.Nonclickable : ColumnHeaderStyle.None, Font = Font };
+            var w = Math.Max(Width, Math.Max(p.PopupWidth, p.PopupFormSize.Width));
+            for (int i = 0; i < cols.Count; i++) view.Columns.Add(caps[i], Math.Max(40, (w - 4) / cols.Count));
+            var sel = ItemIndex;
+            for (int r = 0; r < l.Count; r++)
+            {
+                var it = new ListViewItem(Convert.ToString(ListHelper.Value(l[r], cols[0]))) { Tag = r };
+                for (int i = 1; i < cols.Count; i++) it.SubItems.Add(Convert.ToString(ListHelper.Value(l[r], cols[i])));
+                view.Items.Add(it);
+                if (r == sel) it.Selected = it.Focused = true;
+            }
+            view.Size = new Size(w, Math.Max(Math.Min(l.Count, p.DropDownRows) * (Font.Height + 4) + (p.ShowHeader ? 26 : 6), 40));
+            view.MouseClick += (s, e) => ClosePopup();
+            view.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) ClosePopup(); else if (e.KeyCode == Keys.Escape) CancelPopup(); };
+            return view;
+        }
+        protected internal override object PopupResult() => view != null && view.SelectedItems.Count > 0 ? Properties.GetDataSourceValue(Properties.ValueMember, (int)view.SelectedItems[0].Tag) : EditValue;
+    }
+
+    public class DateEdit : PopupBaseEdit
+    {
+        MonthCalendar cal;
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemDateEdit();
+        public new RepositoryItemDateEdit Properties => (RepositoryItemDateEdit)base.Properties;
+        public DateTime DateTime { get => EditValue is DateTime d ? d : DateTime.MinValue; set => EditValue = value; }
+        protected override Control CreatePopupContent()
+        {
+            cal = new MonthCalendar { MaxSelectionCount = 1 };
+            if (EditValue is DateTime d && d > cal.MinDate && d < cal.MaxDate) cal.SetDate(d);
+            cal.DateSelected += (s, e) => ClosePopup();
+            cal.KeyDown += (s, e) => { if (e.KeyCode == Keys.Escape) CancelPopup(); };
+            return cal;
+        }
+        protected internal override object PopupResult()
+        {
+            var d = cal.SelectionStart.Date;
+            return EditValue is DateTime old ? d + old.TimeOfDay : d;
+        }
+        protected override void OnBoxTextChanged() { }
+        protected override void OnLeave(EventArgs e) { Parse(); base.OnLeave(e); }
+        protected override void OnValidating(CancelEventArgs e) { Parse(); base.OnValidating(e); }
+        void Parse()
+        {
+            if (box.Text == DisplayText || Properties.ReadOnly) return;
+            if (box.Text.Trim().Length == 0) ChangeEditValue(null, true);
+            else if (DateTime.TryParse(box.Text, out var d)) ChangeEditValue(d, true);
+            else UpdateDisplay();
+        }
+    }
+
+    public class BaseSpinEdit : ButtonEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemBaseSpinEdit();
+        protected override void OnButtonClick(ButtonPressedEventArgs e)
+        {
+            base.OnButtonClick(e);
+            if (Properties.ReadOnly) return;
+            if (e.Button.Kind == ButtonPredefines.SpinUp) Spin(true); else if (e.Button.Kind == ButtonPredefines.SpinDown) Spin(false);
+        }
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            base.OnKeyDown(e);
+            if (e.Handled || Properties.ReadOnly) return;
+            if (e.KeyCode == Keys.Up) { Spin(true); e.Handled = true; } else if (e.KeyCode == Keys.Down) { Spin(false); e.Handled = true; }
+        }
+        protected virtual void Spin(bool up) { }
+    }
+
+    public class SpinEdit : BaseSpinEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemSpinEdit();
+        public new RepositoryItemSpinEdit Properties => (RepositoryItemSpinEdit)base.Properties;
+        public decimal Value
+        {
+            get { try { return EditValue == null || EditValue is DBNull ? 0m : Convert.ToDecimal(EditValue); } catch { return 0m; } }
+            set => EditValue = Limit(value);
+        }
+        decimal Limit(decimal v)
+        {
+            var p = Properties;
+            if (!p.IsFloatValue) v = Math.Round(v);
+            if (p.MaxValue > p.MinValue || (p.MaxValue == p.MinValue && p.MaxValue != 0)) v = Math.Max(p.MinValue, Math.Min(p.MaxValue, v));
+            return v;
+        }
+        protected override void Spin(bool up) => ChangeEditValue(Limit(Value + (up ? Properties.Increment : -Properties.Increment)), true);
+        protected override void OnBoxTextChanged()
+        {
+            if (decimal.TryParse(box.Text, out var d)) ChangeEditValue(d, true);
+            else if (box.Text.Trim().Length == 0) ChangeEditValue(0m, true);
+        }
+        protected override void OnLeave(EventArgs e) { ChangeEditValue(Limit(Value), true); base.OnLeave(e); }
+        public event EventHandler ValueChanged { add => Properties.EditValueChanged += value; remove => Properties.EditValueChanged -= value; }
+    }
+
+    public class TimeEdit : BaseSpinEdit
+    {
+        public TimeEdit() { base.EditValue = DateTime.Today; }
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemTimeEdit();
+        public new RepositoryItemTimeEdit Properties => (RepositoryItemTimeEdit)base.Properties;
+        public DateTime Time { get => EditValue is DateTime d ? d : (EditValue is TimeSpan t ? DateTime.Today + t : DateTime.MinValue); set => EditValue = value; }
+        public override string DisplayText => EditValue is DateTime d ? d.ToString(Properties.Mask.EditMask.Length > 0 ? Properties.Mask.EditMask : "HH:mm:ss") : base.DisplayText;
+        protected override void Spin(bool up) => ChangeEditValue(Time.AddMinutes(up ? 1 : -1), true);
+        protected override void OnBoxTextChanged() { }
+        protected override void OnLeave(EventArgs e)
+        {
+            if (box.Text != DisplayText && DateTime.TryParse(box.Text, out var d)) ChangeEditValue(Time.Date + d.TimeOfDay, true);
+            base.OnLeave(e);
+        }
+    }
+
+    public class MemoEdit : TextEdit
+    {
+        protected override TextBox CreateBox() => new TextBox { Multiline = true, ScrollBars = ScrollBars.Vertical, AcceptsReturn = true, WordWrap = true };
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemMemoEdit();
+        public new RepositoryItemMemoEdit Properties => (RepositoryItemMemoEdit)base.Properties;
+        protected internal override void OnPropertiesChanged()
+        {
+            base.OnPropertiesChanged();
+            if (box == null) return;
+            box.ScrollBars = Properties.ScrollBars; box.WordWrap = Properties.WordWrap; box.AcceptsReturn = Properties.AcceptsReturn; box.AcceptsTab = Properties.AcceptsTab;
+        }
+        protected override DevExpress.XtraEditors.ViewInfo.BaseEditViewInfo CreateViewInfo() => new DevExpress.XtraEditors.ViewInfo.MemoEditViewInfo(this) { EditValue = EditValue };
+        public string[] Lines { get => box.Lines; set => EditValue = string.Join(Environment.NewLine, value); }
+    }
+
+    public class MemoExEdit : PopupBaseEdit
+    {
+        TextBox memo;
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemMemoExEdit();
+        public new RepositoryItemMemoExEdit Properties => (RepositoryItemMemoExEdit)base.Properties;
+        protected override Control CreatePopupContent() => memo = new TextBox { Multiline = true, ScrollBars = Properties.ScrollBars, WordWrap = Properties.WordWrap, Text = Convert.ToString(EditValue), Size = new Size(Math.Max(Width, 200), 120) };
+        protected internal override object PopupResult() => memo.Text;
+    }
+
+    public class HyperLinkEdit : ButtonEdit
+    {
+        public HyperLinkEdit()
+        {
+            box.ForeColor = Color.Blue; box.Font = new Font(box.Font, FontStyle.Underline); box.Cursor = Cursors.Hand; box.ReadOnly = true;
+            box.Click += (s, e) => { if (Properties.SingleClick) ShowBrowser(); };
+            box.DoubleClick += (s, e) => { if (!Properties.SingleClick) ShowBrowser(); };
+            box.KeyDown += (s, e) => { if (Properties.StartKey != null && e.KeyCode == Properties.StartKey.Key && e.KeyCode != Keys.None) ShowBrowser(); };
+        }
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemHyperLinkEdit { SingleClick = true };
+        public new RepositoryItemHyperLinkEdit Properties => (RepositoryItemHyperLinkEdit)base.Properties;
+        protected internal override void OnPropertiesChanged() { base.OnPropertiesChanged(); if (box != null) box.ReadOnly = true; }
+        public void ShowBrowser()
+        {
+            if (!Enabled) return;
+            var e = new OpenLinkEventArgs(EditValue ?? Text);
+            if (Properties.RaiseOpenLink(this, e)) return;
+            try { if (e.EditValue != null && e.EditValue.ToString().Length > 0) System.Diagnostics.Process.Start(e.EditValue.ToString()); } catch { }
+        }
+        public event OpenLinkEventHandler OpenLink { add => Properties.OpenLink += value; remove => Properties.OpenLink -= value; }
+    }
+
+    public class BaseCheckEdit : BaseEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemCheckEdit();
+    }
+
+    public class CheckEdit : BaseCheckEdit
+    {
+        readonly CheckBox check;
+        bool syncing;
+        public CheckEdit()
+        {
+            check = new CheckBox { Dock = DockStyle.Fill, AutoSize = false, BackColor = Color.Transparent };
+            check.CheckStateChanged += (s, e) => { if (!syncing) CheckState = check.CheckState; };
+            Forward(check);
+            Controls.Add(check);
+            base.EditValue = false;
+            OnPropertiesChanged();
+        }
+        public new RepositoryItemCheckEdit Properties => (RepositoryItemCheckEdit)base.Properties;
+        public bool Checked { get => CheckState == CheckState.Checked; set => CheckState = value ? CheckState.Checked : CheckState.Unchecked; }
+        public CheckState CheckState
+        {
+            get => Properties.StateOf(EditValue);
+            set
+            {
+                var p = Properties;
+                object v = value == CheckState.Checked ? p.ValueChecked : value == CheckState.Unchecked ? p.ValueUnchecked : p.ValueGrayed;
+                var old = CheckState;
+                ChangeEditValue(v, true);
+                if (old != CheckState) p.RaiseCheckedChanged(this);
+            }
+        }
+        public override object EditValue
+        {
+            get => base.EditValue;
+            set { var old = CheckState; base.EditValue = value; if (old != CheckState) Properties.RaiseCheckedChanged(this); }
+        }
+        public override string Text { get => Properties.Caption; set => Properties.Caption = value; }
+        protected override void UpdateDisplay()
+        {
+            if (check == null) return;
+            syncing = true; check.ThreeState = Properties.AllowGrayed; check.CheckState = CheckState; syncing = false;
+        }
+        protected internal override void OnPropertiesChanged()
+        {
+            if (check == null) return;
+            check.Text = Properties.Caption; check.AutoCheck = !Properties.ReadOnly;
+            check.CheckAlign = Properties.GlyphAlignment == HorzAlignment.Far ? ContentAlignment.MiddleRight : Properties.GlyphAlignment == HorzAlignment.Center ? ContentAlignment.MiddleCenter : ContentAlignment.MiddleLeft;
+            UpdateDisplay();
+        }
+        protected override void FocusInner() => check.Focus();
+        protected override void OnForeColorChanged(EventArgs e) { base.OnForeColorChanged(e); check.ForeColor = ForeColor; }
+        protected override void OnFontChanged(EventArgs e) { base.OnFontChanged(e); check.Font = Font; }
+        public void Toggle() => Checked = !Checked;
+        public event EventHandler CheckedChanged { add => Properties.CheckedChanged += value; remove => Properties.CheckedChanged -= value; }
+        public event EventHandler CheckStateChanged { add => Properties.CheckStateChanged += value; remove => Properties.CheckStateChanged -= value; }
+        public event QueryCheckStateByValueEventHandler QueryCheckStateByValue { add => Properties.QueryCheckStateByValue += value; remove => Properties.QueryCheckStateByValue -= value; }
+    }
+
+    public class RadioGroup : BaseEdit
+    {
+        readonly List<RadioButton> radios = new List<RadioButton>();
+        bool syncing;
+        public RadioGroup() { OnPropertiesChanged(); }
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemRadioGroup();
+        public new RepositoryItemRadioGroup Properties => (RepositoryItemRadioGroup)base.Properties;
+        public int SelectedIndex
+        {
+            get => Properties.Items.GetItemIndexByValue(EditValue);
+            set => EditValue = value >= 0 && value < Properties.Items.Count ? Properties.Items[value].Value : null;
+        }
+        public override object EditValue
+        {
+            get => base.EditValue;
+            set { var old = SelectedIndex; base.EditValue = value; if (old != SelectedIndex) Properties.RaiseSelectedIndexChanged(this); }
+        }
+        protected internal override void OnPropertiesChanged()
+        {
+            if (radios == null) return;
+            SuspendLayout();
+            foreach (var r in radios) { Controls.Remove(r); r.Dispose(); }
+            radios.Clear();
+            var items = Properties.Items;
+            for (int i = 0; i < items.Count; i++)
+            {
+                int idx = i;
+                var r = new RadioButton { Text = items[i].Description, Enabled = items[i].Enabled, Visible = items[i].Visible, AutoSize = false, AutoCheck = !Properties.ReadOnly, BackColor = Color.Transparent, Font = Font, ForeColor = ForeColor };
+                r.CheckedChanged += (s, e) => { if (!syncing && r.Checked) { var old = SelectedIndex; ChangeEditValue(Properties.Items[idx].Value, true); if (old != SelectedIndex) Properties.RaiseSelectedIndexChanged(this); } };
+                Forward(r);
+                radios.Add(r); Controls.Add(r);
+            }
+            ResumeLayout(false);
+            LayoutRadios(); UpdateDisplay();
+        }
+        protected override void OnSizeChanged(EventArgs e) { base.OnSizeChanged(e); LayoutRadios(); }
+        void LayoutRadios()
+        {
+            if (radios == null || radios.Count == 0) return;
+            int n = radios.Count, cols = Properties.Columns > 0 ? Properties.Columns : n;
+            int rowsN = (n + cols - 1) / cols;
+            int w = Math.Max(1, (ClientSize.Width - 4) / cols), h = Math.Max(1, (ClientSize.Height - 4) / rowsN);
+            if (Properties.Columns == 0 && ClientSize.Height >= 2 * 22 * n / 2 && ClientSize.Width < 2 * ClientSize.Height) { cols = 1; rowsN = n; w = ClientSize.Width - 4; h = Math.Max(1, (ClientSize.Height - 4) / n); }
+            for (int i = 0; i < n; i++) radios[i].Bounds = new Rectangle(2 + (i % cols) * w, 2 + (i / cols) * h, w, h);
+        }
+        protected override void UpdateDisplay()
+        {
+            if (radios == null) return;
+            syncing = true; var s = SelectedIndex;
+            for (int i = 0; i < radios.Count; i++) radios[i].Checked = i == s;
+            syncing = false;
+        }
+        protected override void FocusInner() { var s = SelectedIndex; if (s >= 0 && s < radios.Count) radios[s].Focus(); else if (radios.Count > 0) radios[0].Focus(); }
+        public event EventHandler SelectedIndexChanged { add => Properties.SelectedIndexChanged += value; remove => Properties.SelectedIndexChanged -= value; }
+    }
+
+    public class PictureEdit : BaseEdit
+    {
+        readonly PictureBox pic;
+        public PictureEdit()
+        {
+            pic = new PictureBox { Dock = DockStyle.Fill, SizeMode = PictureBoxSizeMode.Zoom, BackColor = Color.Transparent };
+            Forward(pic);
+            Controls.Add(pic);
+            OnPropertiesChanged();
+        }
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemPictureEdit();
+        public new RepositoryItemPictureEdit Properties => (RepositoryItemPictureEdit)base.Properties;
+        public Image Image
+        {
+            get => EditValue as Image ?? (EditValue is byte[] b && b.Length > 0 ? Image.FromStream(new System.IO.MemoryStream(b)) : null);
+            set => EditValue = value;
+        }
+        protected override void UpdateDisplay() { if (pic != null) pic.Image = Image; }
+        protected internal override void OnPropertiesChanged()
+        {
+            if (pic == null) return;
+            switch (Properties.SizeMode)
+            {
+                case PictureSizeMode.Clip: pic.SizeMode = PictureBoxSizeMode.Normal; break;
+                case PictureSizeMode.Stretch: case PictureSizeMode.StretchHorizontal: case PictureSizeMode.StretchVertical: pic.SizeMode = PictureBoxSizeMode.StretchImage; break;
+                case PictureSizeMode.Squeeze: pic.SizeMode = Image != null && Image.Width <= pic.Width && Image.Height <= pic.Height ? PictureBoxSizeMode.CenterImage : PictureBoxSizeMode.Zoom; break;
+                default: pic.SizeMode = PictureBoxSizeMode.Zoom; break;
+            }
+            UpdateDisplay();
+        }
+        public void LoadImage()
+        {
+            using (var d = new OpenFileDialog { Filter = "Images|*.bmp;*.jpg;*.jpeg;*.png;*.gif;*.tif;*.tiff;*.ico|All files|*.*" })
+                if (d.ShowDialog(this) == DialogResult.OK) Image = Image.FromFile(d.FileName);
+        }
+        public void SaveImage()
+        {
+            if (Image == null) return;
+            using (var d = new SaveFileDialog { Filter = "PNG|*.png" })
+                if (d.ShowDialog(this) == DialogResult.OK) Image.Save(d.FileName);
+        }
+        public void CopyImage() { if (Image != null) Clipboard.SetImage(Image); }
+        public void PasteImage() { if (Clipboard.ContainsImage()) Image = Clipboard.GetImage(); }
+        public void CutImage() { CopyImage(); Image = null; }
+        public event EventHandler ImageChanged { add => Properties.EditValueChanged += value; remove => Properties.EditValueChanged -= value; }
+    }
+
+    public class PopupContainerEdit : PopupBaseEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemPopupContainerEdit();
+        public new RepositoryItemPopupContainerEdit Properties => (RepositoryItemPopupContainerEdit)base.Properties;
+        protected internal override bool AcceptOnOutsideClick => true;
+        protected override Popup.PopupBaseForm CreatePopupForm() => new Popup.PopupContainerForm(this);
+        protected override Control CreatePopupContent()
+        {
+            var c = Properties.PopupControl;
+            if (c == null) return null;
+            c.Parent?.Controls.Remove(c); c.Visible = true;
+            return c;
+        }
+        protected internal override object PopupResult() => Properties.RaiseQueryResultValue(this, EditValue);
+        public override string DisplayText => Properties.RaiseQueryDisplayText(this, EditValue, base.DisplayText);
+        public event QueryResultValueEventHandler QueryResultValue { add => Properties.QueryResultValue += value; remove => Properties.QueryResultValue -= value; }
+        public event QueryDisplayTextEventHandler QueryDisplayText { add => Properties.QueryDisplayText += value; remove => Properties.QueryDisplayText -= value; }
+    }
+
+    public class CheckedComboBoxEdit : PopupContainerEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemCheckedComboBoxEdit();
+        public new RepositoryItemCheckedComboBoxEdit Properties => (RepositoryItemCheckedComboBoxEdit)base.Properties;
+        protected internal override bool AcceptOnOutsideClick => true;
+        protected override Popup.PopupBaseForm CreatePopupForm() => new Popup.CheckedPopupContainerForm(this);
+        protected override Control CreatePopupContent()
+        {
+            var list = new CheckedListBoxControl { Dock = DockStyle.Fill, Font = Font };
+            foreach (var i in Properties.Items) list.Items.Add(i);
+            var h = Math.Max(list.ItemHeight * Math.Min(Math.Max(list.Items.Count, 1), Math.Max(Properties.DropDownRows, 7)) + 6, 40);
+            list.ItemCheck += (s, e) => Properties.RaiseItemCheck(this, e);
+            list.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) ClosePopup(); };
+            var panel = new PopupContainerControl { Size = new Size(Math.Max(Width, Properties.PopupFormSize.Width), h), BorderStyle = BorderStyles.NoBorder };
+            panel.Controls.Add(list);
+            return panel;
+        }
+        protected internal override object PopupResult() => CheckedValues();
+        object CheckedValues()
+        {
+            var l = new List<string>();
+            foreach (var i in Properties.Items) if (i.CheckState == CheckState.Checked) l.Add(Convert.ToString(i.Value));
+            return string.Join(Properties.SeparatorChar + " ", l);
+        }
+        public override string DisplayText => Properties.GetDisplayText(EditValue);
+        public void SetEditValue(object value)
+        {
+            var parts = new HashSet<string>();
+            foreach (var s in Convert.ToString(value).Split(Properties.SeparatorChar)) if (s.Trim().Length > 0) parts.Add(s.Trim());
+            foreach (var i in Properties.Items) i.CheckState = parts.Contains(Convert.ToString(i.Value).Trim()) ? CheckState.Checked : CheckState.Unchecked;
+            ChangeEditValue(CheckedValues(), false);
+        }
+        public override object EditValue { get => base.EditValue; set => SetEditValue(value); }
+        public new void RefreshEditValue() => ChangeEditValue(CheckedValues(), false);
+        public void CheckAll() { foreach (var i in Properties.Items) i.CheckState = CheckState.Checked; RefreshEditValue(); }
+        public void SetItemChecked(int index, bool value) { Properties.Items[index].CheckState = value ? CheckState.Checked : CheckState.Unchecked; RefreshEditValue(); }
+        public event ItemCheckEventHandler ItemCheck { add => Properties.ItemCheck += value; remove => Properties.ItemCheck -= value; }
+    }
+
+    public class ColorEdit : PopupBaseEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemColorEdit();
+        public new RepositoryItemColorEdit Properties => (RepositoryItemColorEdit)base.Properties;
+        public Color Color { get => EditValue is Color c ? c : (EditValue is int i ? Color.FromArgb(i) : Color.Empty); set => EditValue = Properties.StoreColorAsInteger ? (object)value.ToArgb() : value; }
+        protected override Control CreatePopupContent()
+        {
+            using (var d = new ColorDialog { Color = Color, FullOpen = true })
+                if (d.ShowDialog(this) == DialogResult.OK) Color = d.Color;
+            return null;
+        }
+        public event EventHandler ColorChanged { add => Properties.EditValueChanged += value; remove => Properties.EditValueChanged -= value; }
+    }
+    public class ColorPickEdit : ColorEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemColorPickEdit();
+        public new RepositoryItemColorPickEdit Properties => (RepositoryItemColorPickEdit)base.Properties;
+    }
+
+    public class TrackBarControl : BaseEdit
+    {
+        protected readonly TrackBar bar;
+        public TrackBarControl()
+        {
+            bar = new TrackBar { Dock = DockStyle.Fill, AutoSize = false };
+            bar.ValueChanged += (s, e) => { if (!Equals(EditValue, bar.Value)) { ChangeEditValue(bar.Value, true); Properties.RaiseValueChanged(this); } };
+            bar.Scroll += (s, e) => Properties.RaiseScroll(this);
+            Forward(bar);
+            Controls.Add(bar);
+            base.EditValue = 0;
+            OnPropertiesChanged();
+        }
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemTrackBar();
+        public new RepositoryItemTrackBar Properties => (RepositoryItemTrackBar)base.Properties;
+        public int Value { get => EditValue == null || EditValue is DBNull ? 0 : Convert.ToInt32(EditValue); set => EditValue = value; }
+        protected override void UpdateDisplay() { if (bar != null) bar.Value = Math.Max(bar.Minimum, Math.Min(bar.Maximum, Value)); }
+        protected internal override void OnPropertiesChanged()
+        {
+            if (bar == null) return;
+            var p = Properties;
+            bar.Minimum = p.Minimum; bar.Maximum = Math.Max(p.Minimum, p.Maximum); bar.SmallChange = p.SmallChange; bar.LargeChange = p.LargeChange;
+            bar.TickFrequency = p.TickFrequency; bar.TickStyle = p.TickStyle; bar.Orientation = p.Orientation;
+            UpdateDisplay();
+        }
+        public event EventHandler ValueChanged { add => Properties.ValueChanged += value; remove => Properties.ValueChanged -= value; }
+        public event EventHandler Scroll { add => Properties.Scroll += value; remove => Properties.Scroll -= value; }
+    }
+    public class ZoomTrackBarControl : TrackBarControl
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemZoomTrackBar();
+        public new RepositoryItemZoomTrackBar Properties => (RepositoryItemZoomTrackBar)base.Properties;
+    }
+
+    public class ProgressBarControl : BaseEdit
+    {
+        readonly ProgressBar bar;
+        public ProgressBarControl()
+        {
+            bar = new ProgressBar { Dock = DockStyle.Fill };
+            Controls.Add(bar); base.EditValue = 0; OnPropertiesChanged();
+        }
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemProgressBar();
+        public new RepositoryItemProgressBar Properties => (RepositoryItemProgressBar)base.Properties;
+        public int Position { get => EditValue == null || EditValue is DBNull ? 0 : Convert.ToInt32(EditValue); set => EditValue = value; }
+        public void PerformStep() => Position = Math.Min(Properties.Maximum, Position + Properties.Step);
+        public void Increment(int value) => Position = Math.Min(Properties.Maximum, Position + value);
+        protected override void UpdateDisplay() { if (bar != null) { bar.Minimum = Properties.Minimum; bar.Maximum = Math.Max(Properties.Minimum, Properties.Maximum); bar.Value = Math.Max(bar.Minimum, Math.Min(bar.Maximum, Position)); } }
+        protected internal override void OnPropertiesChanged() => UpdateDisplay();
+        public event EventHandler PositionChanged { add => Properties.EditValueChanged += value; remove => Properties.EditValueChanged -= value; }
+    }
+    public class MarqueeProgressBarControl : ProgressBarControl
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemMarqueeProgressBar();
+        public new RepositoryItemMarqueeProgressBar Properties => (RepositoryItemMarqueeProgressBar)base.Properties;
+    }
+
+    public enum TokenEditMode { Default, Manual, TokenList }
+    public enum TokenEditAutoHeightMode { Default, Expand, RestrictedExpand }
+    public enum TokenEditValueType { String, List }
+    public class TokenEditToken
+    {
+        public TokenEditToken() { }
+        public TokenEditToken(string description) { Description = description; Value = description; }
+        public TokenEditToken(string description, object value) { Description = description; Value = value; }
+        public string Description { get; set; }
+        public object Value { get; set; }
+        public override string ToString() => Description;
+    }
+    public class TokenEditTokenCollection : System.Collections.ObjectModel.Collection<TokenEditToken>
+    {
+        public void AddToken(object value) => Add(new TokenEditToken(Convert.ToString(value), value));
+        public void AddRange(TokenEditToken[] tokens) { foreach (var t in tokens) Add(t); }
+    }
+    public class TokenEditSeparatorCollection : List<string> { public void AddRange(string[] separators) => base.AddRange(separators); }
+    public class TokenEditTokenClickEventArgs : EventArgs
+    {
+        public TokenEditTokenClickEventArgs(string description, object value) { Description = description; Value = value; }
+        public string Description { get; }
+        public object Value { get; }
+    }
+    public delegate void TokenEditTokenClickEventHandler(object sender, TokenEditTokenClickEventArgs e);
+    public class TokenEditTokenRemovedEventArgs : EventArgs
+    {
+        public TokenEditTokenRemovedEventArgs(TokenEditToken token) { Token = token; }
+        public TokenEditToken Token { get; }
+    }
+    public delegate void TokenEditTokenRemovedEventHandler(object sender, TokenEditTokenRemovedEventArgs e);
+    public class TokenEditValidateTokenEventArgs : EventArgs
+    {
+        public TokenEditValidateTokenEventArgs(string description) { Description = description; }
+        public string Description { get; }
+        public object Value { get; set; }
+        public bool IsValid { get; set; } = true;
+    }
+    public delegate void TokenEditValidateTokenEventHandler(object sender, TokenEditValidateTokenEventArgs e);
+
+    public class TokenEdit : TextEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemTokenEdit();
+        public new RepositoryItemTokenEdit Properties => (RepositoryItemTokenEdit)base.Properties;
+        protected override void OnLeave(EventArgs e)
+        {
+            foreach (var s in box.Text.Split(Properties.Separators.Count > 0 ? Properties.Separators.ToArray() : new[] { "," }, StringSplitOptions.RemoveEmptyEntries))
+                if (s.Trim().Length > 0 && Properties.RaiseValidateToken(this, s.Trim())) { var found = false; foreach (var t in Properties.Tokens) if (t.Description == s.Trim()) found = true; if (!found) Properties.Tokens.Add(new TokenEditToken(s.Trim())); }
+            base.OnLeave(e);
+        }
+        public List<TokenEditToken> SelectedItems { get { var l = new List<TokenEditToken>(); foreach (var s in box.Text.Split(',')) foreach (var t in Properties.Tokens) if (t.Description == s.Trim()) l.Add(t); return l; } }
+        public event TokenEditTokenClickEventHandler TokenClick { add => Properties.TokenClick += value; remove => Properties.TokenClick -= value; }
+        public event TokenEditTokenClickEventHandler TokenDoubleClick { add => Properties.TokenDoubleClick += value; remove => Properties.TokenDoubleClick -= value; }
+        public event TokenEditTokenRemovedEventHandler TokenRemoved { add => Properties.TokenRemoved += value; remove => Properties.TokenRemoved -= value; }
+        public event TokenEditValidateTokenEventHandler ValidateToken { add => Properties.ValidateToken += value; remove => Properties.ValidateToken -= value; }
+    }
+}
+
+namespace DevExpress.Utils.Win
+{
+    public interface IPopupControl
+    {
+        Control PopupWindow { get; }
+        void ShowPopup();
+        void ClosePopup();
+    }
+}
+
+namespace DevExpress.XtraEditors.Popup
+{
+    public class PopupBaseForm : Form
+    {
+        public PopupBaseForm(PopupBaseEdit ownerEdit)
+        {
+            OwnerEdit = ownerEdit; FormBorderStyle = FormBorderStyle.None; ShowInTaskbar = false; StartPosition = FormStartPosition.Manual; KeyPreview = true; TopMost = true;
+        }
+        public PopupBaseEdit OwnerEdit { get; }
+        public virtual object ResultValue => OwnerEdit.PopupResult();
+        protected override void OnKeyDown(KeyEventArgs e) { base.OnKeyDown(e); if (e.KeyCode == Keys.Escape) OwnerEdit.CancelPopup(); }
+        protected override void OnDeactivate(EventArgs e)
+        {
+            base.OnDeactivate(e);
+            if (OwnerEdit.IsPopupOpen && OwnerEdit.PopupWindow == this) OwnerEdit.ClosePopup(OwnerEdit.AcceptOnOutsideClick ? DevExpress.XtraEditors.Controls.PopupCloseMode.Normal : DevExpress.XtraEditors.Controls.PopupCloseMode.Cancel);
+        }
+    }
+    public class PopupLookUpEditForm : PopupBaseForm { public PopupLookUpEditForm(PopupBaseEdit ownerEdit) : base(ownerEdit) { } }
+    public class PopupContainerForm : PopupBaseForm { public PopupContainerForm(PopupBaseEdit ownerEdit) : base(ownerEdit) { } }
+    public class CheckedPopupContainerForm : PopupContainerForm { public CheckedPopupContainerForm(PopupBaseEdit ownerEdit) : base(ownerEdit) { } }
+}
