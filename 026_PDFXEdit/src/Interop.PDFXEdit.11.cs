@@ -75,7 +75,7 @@ namespace PDFXEdit
             [return: MarshalAs(UnmanagedType.Interface)]
             IPXC_Document OpenDocumentFrom(
                             [In, MarshalAs(UnmanagedType.IUnknown)] object pSrc, 
-                            [In, MarshalAs(UnmanagedType.Interface)] IPXC_DocAuthCallback pAuthCallback, 
+                            [In, MarshalAs(UnmanagedType.Interface)] IPXC_DocAuthCallback pAuthCallback = null, 
                             [In, MarshalAs(UnmanagedType.Interface)] IProgressMon pProgressMon = null, 
                             [In, ComAliasName("PDFXEdit.ULONG_T")] uint nFlags = 0, 
                             [In, ComAliasName("PDFXEdit.ULONG_T")] uint nRestrictPerms = 0);

@@ -87,7 +87,7 @@ namespace PDFXEdit
         void ZoomToRect([In] ref tagRECT stRect, [In] bool bZoomIn, [In] bool bAllowSmooth = false);
 
         [DispId(0x6004000B), MethodImpl(MethodImplOptions.InternalCall)]
-        void ZoomToPoint([In] double nZoomLevel, [In] ref tagPOINT stInPoint, [In, Optional, DefaultParameterValue(0)] ref tagPOINT stDestPoint, [In] bool bAllowSmooth = false);
+        void ZoomToPoint([In] double nZoomLevel, [In] ref tagPOINT stInPoint, [In, Optional] ref tagPOINT stDestPoint, [In] bool bAllowSmooth = false);
 
         [DispId(0x6004000C)]
         int Cursor { [DispId(0x6004000C), MethodImpl(MethodImplOptions.InternalCall)] get; [DispId(0x6004000C), MethodImpl(MethodImplOptions.InternalCall)] [param: In] set; }
@@ -175,7 +175,7 @@ namespace PDFXEdit
         /// when omitted, which leaves the flag set unchanged by these arguments.
         /// </summary>
         [DispId(0x60040025), MethodImpl(MethodImplOptions.InternalCall)] [return: ComAliasName("PDFXEdit.ULONG_T")]
-        uint SnapPoint([In, ComAliasName("PDFXEdit.ULONG_T")] uint nPageIdx, [In] ref PDFXEdit.PXC_Point ptIn, [Out] out PDFXEdit.PXC_Point ptOut, [In, Optional, ComAliasName("PDFXEdit.ULONG_T")] uint nAddFlags, [In, Optional, ComAliasName("PDFXEdit.ULONG_T")] uint nRemoveFlags, [In, Optional, DefaultParameterValue(0)] ref PXV_SnapParams pSnapParams, [In, Optional, DefaultParameterValue(0)] ref PXV_GridParams pGridParams);
+        uint SnapPoint([In, ComAliasName("PDFXEdit.ULONG_T")] uint nPageIdx, [In] ref PDFXEdit.PXC_Point ptIn, [Out] out PDFXEdit.PXC_Point ptOut, [In, Optional, ComAliasName("PDFXEdit.ULONG_T")] uint nAddFlags, [In, Optional, ComAliasName("PDFXEdit.ULONG_T")] uint nRemoveFlags, [In, Optional] ref PXV_SnapParams pSnapParams, [In, Optional] ref PXV_GridParams pGridParams);
 
         [DispId(0x60040026), MethodImpl(MethodImplOptions.InternalCall)]
         void ShowSnapMark([In] ref PDFXEdit.PXV_SnapInfo stInfo, [In] bool bForceUpdate = false);

@@ -66,7 +66,7 @@ namespace PDFXEdit {
         [MethodImpl(MethodImplOptions.InternalCall)][return: MarshalAs(UnmanagedType.Interface)]
         IPXC_Annotation InsertNewAnnot([In(), ComAliasName("PDFXEdit.ULONG_T")] uint nAnnotType, [In()] ref PXC_Rect stLocation, [In(), ComAliasName("PDFXEdit.ULONG_T")] uint nPos = 4294967295u);
         [MethodImpl(MethodImplOptions.InternalCall)][return: MarshalAs(UnmanagedType.Interface)]
-        IPXC_Annotation InsertNewAnnotFromDict([In(), MarshalAs(UnmanagedType.Interface)] IPXS_PDFVariant pAnnotDict, [Optional(), DefaultParameterValue(0), In()] ref PXC_Rect stLocation, [In(), ComAliasName("PDFXEdit.ULONG_T")] uint nPos = 4294967295u);
+        IPXC_Annotation InsertNewAnnotFromDict([In(), MarshalAs(UnmanagedType.Interface)] IPXS_PDFVariant pAnnotDict, [Optional(), In()] ref PXC_Rect stLocation, [In(), ComAliasName("PDFXEdit.ULONG_T")] uint nPos = 4294967295u);
         [MethodImpl(MethodImplOptions.InternalCall)]
         void RemoveAnnots([In(), ComAliasName("PDFXEdit.ULONG_T")] uint nIndex, [In(), ComAliasName("PDFXEdit.ULONG_T")] uint nCount);
         [MethodImpl(MethodImplOptions.InternalCall)]

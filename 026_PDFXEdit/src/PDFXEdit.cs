@@ -8,7 +8,7 @@ namespace PDFXEdit
 //-----------------------------------------------------------------------------
 [Guid("4A690B54-0046-47E7-960E-9C2630770D20"), TypeLibType(4288)]
 [ComImport]
-public interface ICab
+public partial interface ICab
 {
 	/// <summary>
 	/// The type library flags mark this interface as dual, so calls go through the vtable. Keep the
@@ -47,7 +47,7 @@ public interface ICab
 //-----------------------------------------------------------------------------
 [Guid("3EDEE1C3-AA36-4DAA-8C8E-58AAD6EEC086"), TypeLibType(4288)]
 [ComImport]
-public interface ICabNode : IEnumerable
+public partial interface ICabNode : IEnumerable
 {
 	[MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
 	[DispId(1610743827)]

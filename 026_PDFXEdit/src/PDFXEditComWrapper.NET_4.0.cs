@@ -143,7 +143,6 @@ namespace PDFXEdit
         }
         public void Dispose()
         {
-            Finalize();
             System.GC.SuppressFinalize(this);
         }
     }
@@ -328,7 +327,7 @@ namespace PDFXEdit
     /// runtime forwards each call to the COM object.
     /// </summary>
     [System.Runtime.InteropServices.ComImport, System.Runtime.InteropServices.TypeLibType((short)2), System.Runtime.InteropServices.ClassInterface((short)0), System.Runtime.InteropServices.Guid("C0CBD784-C097-4EA2-858E-5F4B223C5C4F")]
-    public class CoAUX_CabClass : ICabNode, CoAUX_Cab, ICab, System.Collections.IEnumerable
+    public partial class CoAUX_CabClass : ICabNode, CoAUX_Cab, ICab, System.Collections.IEnumerable
     {
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.InternalCall), System.Runtime.InteropServices.DispId(1610743827)]
         public virtual extern bool GetBool([System.Runtime.InteropServices.In, System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPWStr)] string sKey, [System.Runtime.InteropServices.In]

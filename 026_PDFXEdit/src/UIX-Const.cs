@@ -588,11 +588,6 @@ public enum UIX_PictureStyleFlags {
 	UIX_PictureStyle_MouseTransp	= 0x00010000 // mouse transparent
 };
 
-public enum UIX_GroupStyleFlags {
-	UIX_GroupStyle_Flat =		0x00000100,	// рамка по периметру
-	UIX_GroupStyle_Bold =		0x00000400	
-};
-
 public enum UIX_FrameStyleFlags {
 	UIX_FrameStyle_Right		= 0x00000100,	// картинка будет прижата к правой границе
 	UIX_FrameStyle_Bottom		= 0x00000200,	// картинка будет прижата к нижней границе
@@ -619,16 +614,8 @@ public enum UIX_CmdLineStyleFlags {
 };
 public enum UIX_CmdPaneDrawFlags {
 };
-public enum UIX_CmdPaneStyleFlags {
-	UIX_CmdPaneStyle_LargeIcons = 0x00000100,
-	UIX_CmdPaneStyle_NoCaption = 0x00000200
-};
 public enum UIX_CmdProgressStyleFlags {
 	UIX_CmdProgressStyle_ShowPercentsText = 0x00000100
-};
-public enum UIX_CmdBarStyleFlags {
-	UIX_CmdBarStyle_FlyoutOnHover = 0x00000100,
-	UIX_CmdBarStyle_TransparentItems = 0x00000200
 };
 
 public enum UIX_ControlsLockStyleFlags {
