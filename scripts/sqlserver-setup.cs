@@ -1,0 +1,53 @@
+// Run by scripts/sqlserver.sh with Mono's csharp shell: creates the database on the SQL Server stand-in from
+// 014_ServerApplication's scripts the way setupStatus.CreateDatabase_Table_functions does (batches split at GO,
+// the same replacements), then sets the registry values the programs read (HKLM Software\Melranex\DVSB\Server).
+using System.Data.SqlClient;
+using System.IO;
+using System.Text.RegularExpressions;
+
+var env = System.Environment.GetEnvironmentVariables();
+string port = (string)env["SQLSTANDIN_PORT"], src = (string)env["DVSB_SQL_DIR"], db = (string)env["DVSB_DB"], docs = (string)env["DVSB_DOCS"], pwd = (string)env["DVSB_SAPWD"];
+string instance = "127.0.0.1," + port;
+var cs = new SqlConnectionStringBuilder { DataSource = instance, UserID = "sa", Password = pwd, InitialCatalog = "master", Encrypt = true, TrustServerCertificate = true };
+
+System.Action<SqlConnection, string> RunScript = (c, text) =>
+{
+    foreach (var batch in Regex.Split(text, @"^\s*GO\s*$", RegexOptions.Multiline | RegexOptions.IgnoreCase))
+        if (batch.Trim().Length > 0) new SqlCommand(batch, c) { CommandTimeout = 0 }.ExecuteNonQuery();
+};
+System.Func<string, string> Read = name => File.ReadAllText(Path.Combine(src, name));
+
+try {
+using (var c = new SqlConnection(cs.ConnectionString))
+{
+    c.Open();
+    var exists = new SqlCommand("SELECT COUNT(*) FROM sys.databases WHERE name = @n", c);
+    exists.Parameters.AddWithValue("@n", db);
+    if (System.Convert.ToInt32(exists.ExecuteScalar()) == 0)
+    {
+        new SqlCommand("EXEC sp_configure filestream_access_level, 1 RECONFIGURE WITH OVERRIDE", c).ExecuteNonQuery();
+        RunScript(c, Read("DVSBDATABASE.sql").Replace(@"C:\DVSB Data\DB", docs + @"\DB").Replace(@"C:\DVSB Data", docs));
+        RunScript(c, Regex.Replace(Read("DVSBTABLE.sql"), @"\bDVSB\b", db));
+        RunScript(c, Regex.Replace(Read("DVSBFUN.sql"), @"\bDVSB\b", db));
+        RunScript(c, Regex.Replace(Regex.Replace(Read("DVSBPROC.sql"), @"\bDVSB\b", db), "<<SampleXXXDatabase>>", "General"));
+        RunScript(c, Regex.Replace(Read("DEFAULTEFORMS.sql"), @"\bDVSB\b", db));
+        RunScript(c, Read("CREATEMELRANEXLOGIN.sql").Replace("DVSBSA_8uSr@CLd8", pwd.Replace("'", "''")));
+        System.Console.WriteLine("database " + db + " created");
+    }
+}
+} catch (System.Exception e) { System.Console.Error.WriteLine(e.Message); System.Environment.Exit(1); }
+
+// The passwords stay plain: the product encrypts them with a key that is a placeholder here, and the stand-in
+// takes any password.
+var key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"Software\Melranex\DVSB\Server");
+key.SetValue("SQLInstanceName", instance);
+key.SetValue("DBName", db);
+key.SetValue("DBUser", "sa");
+key.SetValue("SAPwd", pwd);
+key.SetValue("DVSBSa", pwd);
+key.SetValue("Adminpwd", pwd);
+key.SetValue("DocsLocation", docs);
+key.SetValue("InstallDBbyUs", "True");
+key.SetValue("FileStreamExist", "True");
+key.Close();
+System.Console.WriteLine("registry set: SQLInstanceName=" + instance + " DBName=" + db);

@@ -1,0 +1,27 @@
+#!/usr/bin/env bash
+# Starts the SQL Server stand-in (stubs/SqlServer) on 127.0.0.1, creates the database from 014's scripts the way
+# setup does and sets the registry values the programs read under Mono. Usage: scripts/sqlserver.sh [start|stop]
+# Settings (environment): SQLSTANDIN_PORT (14333), SQLSTANDIN_DATA (~/.dvsb-sqlserver), DVSB_DB (DVSB),
+# DVSB_DOCS (~/DVSB Data), DVSB_SAPWD (standin).
+set -e
+root="$(cd "$(dirname "$0")/.." && pwd)"
+export SQLSTANDIN_PORT="${SQLSTANDIN_PORT:-14333}" DVSB_DB="${DVSB_DB:-DVSB}" DVSB_SAPWD="${DVSB_SAPWD:-standin}"
+export DVSB_DOCS="${DVSB_DOCS:-$HOME/DVSB Data}" DVSB_SQL_DIR="${DVSB_SQL_DIR:-$root/014_ServerApplication/src}"
+data="${SQLSTANDIN_DATA:-$HOME/.dvsb-sqlserver}"
+exe="$root/stubs/SqlServer/bin/Debug/net48/SqlServer.exe"
+listening() { (exec 3<>"/dev/tcp/127.0.0.1/$SQLSTANDIN_PORT") 2>/dev/null; }
+
+if [ "$1" = "stop" ]; then
+  [ -f "$data/server.pid" ] && kill "$(cat "$data/server.pid")" 2>/dev/null && rm -f "$data/server.pid"
+  exit 0
+fi
+mkdir -p "$data" "$DVSB_DOCS/DB"
+[ -f "$exe" ] || dotnet build "$root/stubs/SqlServer/SqlServer.csproj" -v q -nologo
+if ! listening; then
+  nohup mono "$exe" "$SQLSTANDIN_PORT" "$data" >"$data/server.log" 2>&1 &
+  echo $! >"$data/server.pid"
+  for i in $(seq 1 100); do listening && break; sleep 0.1; done
+  listening || { cat "$data/server.log"; exit 1; }
+fi
+csharp -r:System.Data.dll "$root/scripts/sqlserver-setup.cs"
+echo "SQL Server stand-in on 127.0.0.1,$SQLSTANDIN_PORT (data in $data)"
