@@ -17,7 +17,7 @@ Public Class FrmExternalUser
             DvExternalUserControl1.intSaveMode = intSaveMode
             DvExternalUserControl1.ControlUseAt = DVUser.DVUserModule.UseAt.DC
         Catch ex As Exception
-            GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.SecurityControl, ex)
+            GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
         End Try
     End Sub
 

@@ -112,7 +112,7 @@ Partial Friend Class frmWatchFolderWizard
     ''' Held as a field so one read-only editor instance can be assigned to several columns instead
     ''' of being created per column.
     ''' </summary>
-    Private reptxt_readonly As RepositoryItemTextEdit
+    Private reptxt_readonly As New RepositoryItemTextEdit
     Private DSTMP As DataSet
     Private DSTMP_copy As DataSet
     Private DTDATES As DataTable

@@ -36,6 +36,7 @@ Partial Module MainModule
     Const ERROR_NO_NET_OR_BAD_PATH As Long = 1203
     Const ERROR_NO_NETWORK As Long = 1222
     Const ERROR_NOT_CONNECTED As Long = 2250
+    Private Declare Function WNetGetConnection Lib "mpr.dll" Alias "WNetGetConnectionA" (ByVal lpszLocalName As String, ByVal lpszRemoteName As System.Text.StringBuilder, ByRef cbRemoteName As Integer) As Integer
     Public Cl_En As CultureInfo
     Private oGdPictureImaging As GdPicture10.GdPictureImaging
     Private oGDPViewver As GdPicture10.GdViewer

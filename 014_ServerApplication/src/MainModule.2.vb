@@ -216,6 +216,27 @@ Partial Module MainModule
             Return False
         End Try
     End Function
+    ''' <summary>
+    ''' The trial runs 30 days from SYSDSBK INSTALLDATE (MM/dd/yyyy) and ends early once
+    ''' INSTALLFLAG reads TRUE. No INSTALLDATE yet is a fresh install on its first day; a date
+    ''' that cannot be read counts as expired. Sets leftDays.
+    ''' </summary>
+    Private Function IsTrialPeriodExpired() As Boolean
+        Try
+            Dim key As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\SYSDSBK")
+            If key Is Nothing OrElse key.GetValue("INSTALLDATE") Is Nothing Then
+                leftDays = 30
+                Return False
+            End If
+            If DecryptString(CStr(key.GetValue("INSTALLFLAG")), "ENCRYPTION_KEY_PLACEHOLDER", False) = "TRUE" Then Return True
+            Dim installDate As Date = Date.ParseExact(DecryptString(CStr(key.GetValue("INSTALLDATE")), "ENCRYPTION_KEY_PLACEHOLDER", False), "MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture)
+            leftDays = 30 - CInt(DateDiff(DateInterval.Day, installDate, Today))
+            Return leftDays <= 0
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            Return True
+        End Try
+    End Function
     Private Function IsRegister() As Boolean
         Dim strKey1, strKey2 As String
         Dim flagNewKey1 As Boolean = False

@@ -11,7 +11,6 @@ Imports System.Data.OleDb
 #End Region
 
 Partial Module MainModule
-    Public Const TRIAL_USER As Integer = 1 + 9
 
 #Region "Validate Keys"
     Public Function ValidateKeyMelranexDigitalsignature(ByVal strKey1 As String, ByVal strKey2 As String, ByVal strKey3 As String, ByVal strKey4 As String, ByVal strKey5 As String) As Boolean

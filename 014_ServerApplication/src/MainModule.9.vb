@@ -8,6 +8,54 @@ Partial Module MainModule
     ''' </summary>
     Public strNoOfUsers_Conc As Int16
 
+    ''' <summary>
+    ''' Named users of a licensed install: the users of DVSBKEY and of each added key DVSB1 to
+    ''' DVSB(Key# - 1), each read from its key as FrmKeyDetails shows it.
+    ''' </summary>
+    Public Sub UserCount()
+        Try
+            Dim names As New List(Of String) From {"DVSBKEY"}
+            For kN As Integer = 1 To CInt(Val(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("Key#"))) - 1
+                names.Add("DVSB" & kN)
+            Next
+            strNoOfUsers = 0
+            For Each name As String In names
+                Dim str As String = DecryptString(CStr(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue(name)), CpuId, False)
+                If str Is Nothing OrElse str.Length < 25 Then Continue For
+                If Mid(str, 19, 1) > "M" Then
+                    strNoOfUsers += Val(Chr(Asc(Mid(str, 7, 1)) - 17))
+                Else
+                    strNoOfUsers += Val(Chr(Asc(Mid(str, 7, 1)) - 17)) * 10 + Val(Chr(Asc(Mid(str, 19, 1)) - 17))
+                End If
+            Next
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If show_error = True Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Keys stored against the old machine id (oldId) are stored again against the current one:
+    ''' every licence key value of the server key (the *KEY values and the numbered DVSB, EDVSB,
+    ''' RDVSB and CONCKEY ones) that opens with oldId.
+    ''' </summary>
+    Public Sub ConvertKeysCPUtoHDD(ByVal oldId As String, ByVal newId As String)
+        Try
+            Dim key As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True)
+            For Each name As String In key.GetValueNames()
+                If Not (name.ToUpper.EndsWith("KEY") OrElse System.Text.RegularExpressions.Regex.IsMatch(name, "^(DVSB|EDVSB|RDVSB|CONCKEY)\d+$", System.Text.RegularExpressions.RegexOptions.IgnoreCase)) Then Continue For
+                Dim value As String = CStr(key.GetValue(name))
+                If value = "" Then Continue For
+                Dim failed As Boolean = False
+                Dim plain As String = DecryptString(value, oldId, failed)
+                If Not failed AndAlso plain IsNot Nothing Then key.SetValue(name, EncryptString(plain, newId))
+            Next
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If show_error = True Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
     Public Sub UserCountConcurrent()
         Try
             Dim remnoEnc As String

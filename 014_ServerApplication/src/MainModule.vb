@@ -31,6 +31,120 @@ Partial Module MainModule
     Public DVsa As String
     Public dbUserName As String
     Dim srv As Microsoft.SqlServer.Management.Smo.Server
+    ''' <summary>The main window, made by Main and by frmActivation when it has none yet.</summary>
+    Public objSerMan As frmServer
+    ''' <summary>Logged-in admin (frmLogin) and the mode it connected in (ConnMode: 1 connect, 3 tray only).</summary>
+    Public strUserId As String
+    Public strUserName As String
+    Public strConnectMode As Integer
+    ''' <summary>Start hidden in the tray (frmServer_Load).</summary>
+    Public blnSilent As Boolean
+    ''' <summary>Folder of the workflow html templates, handed to the workflow control.</summary>
+    Public WFHtmlFileLocation As String = Application.StartupPath
+    ''' <summary>Trial days left, set by IsTrialPeriodExpired and by frmActivation's trial keys.</summary>
+    Public leftDays As Integer
+    ''' <summary>Parameter names and values handed to the stored procedure calls.</summary>
+    Public arrParam, arrValue As ArrayList
+    ''' <summary>Folders inside the repository "DVSB Data": database files, documents; and the
+    ''' name the repository is moved aside to as the safe point of a restore.</summary>
+    Public Const databaseFolderName As String = "DB"
+    Public Const documentFolderName As String = "Docs"
+    Public Const safepoint_foldername As String = "DVSB Data_SafePoint"
+    ''' <summary>Prefix of the scheduled tasks made for the data export jobs.</summary>
+    Public Const DataExportJobPrefix As String = "MelranexDataExport_"
+    ''' <summary>Set by frmDBChange/frmSetup when the chosen database is new and empty.</summary>
+    Public blnGotoDBempyfuncion As Boolean
+    ''' <summary>Mask chosen in frmMaskProp, read back by frmAddProperties ("" for none).</summary>
+    Public STRMASKID As String = ""
+
+    ''' <summary>Connection as the database user (DBUser with the DVSBSA password) instead of sa.</summary>
+    Public ReadOnly Property connectionStringDBuser As String
+        Get
+            Return GalbeRio.ModMain.GetSQLConnectionStringBuilder(sqlInstanceName, dbUserName, DVsa, DBName, "True", "True", Nothing, Nothing, Nothing)
+        End Get
+    End Property
+
+    ''' <summary>Caption of the repository root in the open-vault tree (SERVERSETTINGS ROOTNODE).</summary>
+    Public ReadOnly Property openVaultMainNodeName As String
+        Get
+            Try
+                Return CStr(objDB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='ROOTNODE'", False))
+            Catch ex As Exception
+                WriteLogServer(ex.ToString)
+                Return "Documents"
+            End Try
+        End Get
+    End Property
+
+    ''' <summary>Splits a certificate subject (CN=a, O="b, c", C=US) at the commas outside quotes.</summary>
+    Public Function ConvertSubjecttoStringArr(ByVal subject As String) As String()
+        Dim parts As New List(Of String)
+        Dim start As Integer = 0
+        Dim inQuote As Boolean = False
+        For i As Integer = 0 To subject.Length - 1
+            If subject(i) = """"c Then inQuote = Not inQuote
+            If subject(i) = ","c AndAlso Not inQuote Then
+                parts.Add(subject.Substring(start, i - start))
+                start = i + 1
+            End If
+        Next
+        parts.Add(subject.Substring(start))
+        Return parts.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Start of dvSvrMgr.exe: the settings (else the setup wizard), the machine id, the database
+    ''' and file service check, the licence/trial check, login, then the main window.
+    ''' </summary>
+    Public Sub Main()
+        Application.EnableVisualStyles()
+        Application.SetCompatibleTextRenderingDefault(False)
+        RegistryEnry()
+        SetThreadSkin()
+        If Not CheckMelranexRegitryEntries() Then
+            Dim setup As New frmSetup
+            setup.ShowDialog()
+            If Not CheckMelranexRegitryEntries() Then Exit Sub
+        End If
+        DVsa = DecryptString(CStr(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("DVSBSa")), "", False)
+        dbUserName = CStr(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("DBUser"))
+        blnSQLhandleByUS = CBool(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("InstallDBbyUs", False))
+        CpuId = GetCpuid()
+        ' The database comes first: IsRegister writes the add-on flags through objDB.
+        If Not checkSQL_FileServer() Then Exit Sub
+        ' Without a valid licence, and on each start of a trial, the activation screen comes up:
+        ' OK (activated, or trial extended) checks again, Ignore (Continue trial) goes on in trial.
+        If Not IsRegister() OrElse blnTrail Then
+            Select Case New frmActivation("S").ShowDialog()
+                Case DialogResult.OK
+                    If Not IsRegister() Then Exit Sub
+                Case DialogResult.Ignore
+                    If Not blnTrail Then Exit Sub
+                Case Else
+                    Exit Sub
+            End Select
+        End If
+        Select Case New frmLogin().ShowDialog()
+            Case DialogResult.OK
+            Case DialogResult.Ignore
+                strConnectMode = ConnMode.Logoff
+            Case Else
+                Exit Sub
+        End Select
+        objSerMan = New frmServer
+        Application.Run(objSerMan)
+    End Sub
+
+    ''' <summary>Text of a message tag from the messages resource; Nothing for an unknown tag.</summary>
+    Public Function Message(ByVal tag As String) As String
+        Try
+            Return My.Resources.messages.ResourceManager.GetString(tag)
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If show_error Then MsgBox(ex.ToString)
+            Return ""
+        End Try
+    End Function
 
     ''' <summary>
     ''' When called from setup config, this method creates its own objDB and disposes it in Finally.
@@ -382,7 +496,7 @@ Partial Module MainModule
             yyyy = Mid(strdate, 7, 4)
             Dim indatevar As DateTime
             indatevar = New DateTime(yyyy, mm, dd)
-            indatevar = DateAdd(DateInterval.Day, strfreq, indatevar)
+            indatevar = DateAdd(DateInterval.Day, Val(strfreq), indatevar)
 
             Select Case alertop
                 Case AlertOperation.Insert

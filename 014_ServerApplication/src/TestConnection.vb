@@ -69,7 +69,7 @@ Public Class TestConnection
 
             arr.Add("SERVER")
             arrID.Add(server)
-            arrcond.Add(ENUM_WHERECLAUSE.AND_LIKE)
+            arrcond.Add(ParameterDirection.Input)
             arrSQLDataType.Add(SqlDbType.NVarChar)
             arrSize.Add(128)
 
@@ -77,7 +77,7 @@ Public Class TestConnection
             ' sp_dropserver fails while logins are mapped to the server unless droplogins is
             ' passed.
             arrID.Add("DROPLOGINS".ToLower())
-            arrcond.Add(ENUM_WHERECLAUSE.AND_LIKE)
+            arrcond.Add(ParameterDirection.Input)
             arrSQLDataType.Add(SqlDbType.Char)
             arrSize.Add(10)
 

@@ -15,6 +15,20 @@ Partial Public Class frmActivation
     Inherits DevExpress.XtraEditors.XtraForm
 
     ''' <summary>
+    ''' Key used to read back CONCUSER: it is stored by EncryptString with "1m22vvv5", which
+    ''' GalbeRio pairs with DecryptString's default "".
+    ''' </summary>
+    Private ReadOnly strGetPass As String = ""
+
+    ''' <summary>
+    ''' First pass of CmdActivate: the key (spaces and dashes dropped) is checked with the
+    ''' activation service before ActivateAllKey4 stores any key. strOption "S" is the base key.
+    ''' </summary>
+    Private Function ActivateKey4(ByVal strOption As String, ByVal passKey As String) As Boolean
+        Return getActivationStatus(Replace(Replace(passKey, " ", ""), "-", ""), strOption)
+    End Function
+
+    ''' <summary>
     ''' strOption "S" activates a base key. Any other option stores the add-on key selected by
     ''' strOAflag. All values go under HKLM\Software\Melranex\DVSB\Server and Software\SYSDSBK.
     ''' </summary>

@@ -29,7 +29,32 @@ Partial Public Class frmActivation
         End Try
     End Function
 
-    Private Sub lnkExtendTrial_OpenLink(sender As Object, e As DevExpress.XtraEditors.Controls.OpenLinkEventArgs)
+    Private Sub frmActivation_Load(sender As Object, e As EventArgs) Handles Me.Load
+        Try
+            LoadApplicationIcon(Me)
+            licTable = licenseTable()
+            gdKeys.DataSource = licTable
+            ' Continue trial is offered only while the trial runs (IsRegister set blnTrail).
+            btnContinueTrial.Visible = blnTrail AndAlso strMode = "S"
+            lnkExtendTrial.Visible = btnContinueTrial.Visible
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If show_error = True Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>Goes on with the trial: Ignore tells the start that no key was entered.</summary>
+    Private Sub btnContinueTrial_Click(sender As Object, e As EventArgs) Handles btnContinueTrial.Click
+        Me.DialogResult = DialogResult.Ignore
+        Me.Close()
+    End Sub
+
+    Private Sub cmdCancel_Click(sender As Object, e As EventArgs) Handles cmdCancel.Click
+        Me.DialogResult = DialogResult.Cancel
+        Me.Close()
+    End Sub
+
+    Private Sub lnkExtendTrial_OpenLink(sender As Object, e As DevExpress.XtraEditors.Controls.OpenLinkEventArgs) Handles lnkExtendTrial.OpenLink
         Try
 
             Dim frm As New frmExtendTrial

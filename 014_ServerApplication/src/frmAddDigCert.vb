@@ -41,7 +41,7 @@ Public Class frmAddDigCert
                 End If
             End If
         Catch ex As Exception
-            WriteLogError(LogLocation.All, ex)
+            WriteLogError(LogLocation.Server, ex)
         End Try
 
     End Sub
@@ -151,7 +151,7 @@ Public Class frmAddDigCert
 
             lkpuser.Focus()
         Catch ex As Exception
-            WriteLogError(LogLocation.All, ex)
+            WriteLogError(LogLocation.Server, ex)
         Finally
             blnformloaded = True
         End Try
@@ -171,7 +171,7 @@ Public Class frmAddDigCert
             End If
 
         Catch ex As Exception
-            WriteLogError(LogLocation.All, ex)
+            WriteLogError(LogLocation.Server, ex)
         End Try
     End Sub
     Private Function createEndUserConfigFile() As String
@@ -301,7 +301,7 @@ Public Class frmAddDigCert
 
             Return strFileName
         Catch ex As Exception
-            WriteLogError(LogLocation.All, ex)
+            WriteLogError(LogLocation.Server, ex)
             Return ""
         End Try
     End Function
@@ -371,7 +371,7 @@ Public Class frmAddDigCert
 
             Return True
         Catch ex As Exception
-            WriteLogError(LogLocation.All, ex)
+            WriteLogError(LogLocation.Server, ex)
         End Try
     End Function
     Private Sub REVOKECERT(ByVal DTU As DataTable)
@@ -410,7 +410,7 @@ Public Class frmAddDigCert
 
 
         Catch ex As Exception
-            WriteLogError(LogLocation.All, ex)
+            WriteLogError(LogLocation.Server, ex)
         End Try
     End Sub
     ''' <summary>
@@ -475,7 +475,7 @@ Public Class frmAddDigCert
             End If
 
         Catch ex As Exception
-            WriteLogError(LogLocation.All, ex)
+            WriteLogError(LogLocation.Server, ex)
         End Try
     End Sub
 
@@ -757,7 +757,7 @@ Public Class frmAddDigCert
             End If
 
         Catch ex As Exception
-            WriteLogError(LogLocation.All, ex)
+            WriteLogError(LogLocation.Server, ex)
         End Try
     End Sub
     Private Function SAVECERT() As Boolean
@@ -877,7 +877,7 @@ Public Class frmAddDigCert
             blnCertSaved = True
             Return True
         Catch ex As Exception
-            WriteLogError(LogLocation.All, ex)
+            WriteLogError(LogLocation.Server, ex)
             Return False
         End Try
     End Function
@@ -886,7 +886,7 @@ Public Class frmAddDigCert
             Me.DialogResult = Windows.Forms.DialogResult.Cancel
             Me.Close()
         Catch ex As Exception
-            WriteLogError(LogLocation.All, ex)
+            WriteLogError(LogLocation.Server, ex)
         End Try
     End Sub
 
@@ -900,7 +900,7 @@ Public Class frmAddDigCert
             End If
 
         Catch ex As Exception
-            WriteLogError(LogLocation.All, ex)
+            WriteLogError(LogLocation.Server, ex)
         End Try
     End Sub
 End Class

@@ -76,12 +76,12 @@ Public Class frmAddMask
         Try
 
             If txtSample.Text.Trim = "" Then
-                XtraMessageBox.Show(Message("A437"), strDVTitleClient, MessageBoxButtons.OK)
+                DevExpress.XtraEditors.XtraMessageBox.Show(Message("A437"), strDVTitleClient, MessageBoxButtons.OK)
                 txtSample.Focus()
                 Return False
             End If
             If txtMaskName.Text.Trim = "" Then
-                XtraMessageBox.Show(Message("A438"), strDVTitleClient, MessageBoxButtons.OK)
+                DevExpress.XtraEditors.XtraMessageBox.Show(Message("A438"), strDVTitleClient, MessageBoxButtons.OK)
                 txtMaskName.Focus()
                 Return False
             End If
@@ -97,7 +97,7 @@ Public Class frmAddMask
             End If
 
             If i > 0 Then
-                XtraMessageBox.Show(Message("A439"), strDVTitleClient, MessageBoxButtons.OK)
+                DevExpress.XtraEditors.XtraMessageBox.Show(Message("A439"), strDVTitleClient, MessageBoxButtons.OK)
                 txtMaskName.Focus()
                 Return False
             End If

@@ -44,6 +44,14 @@ Partial Public Class frmAddProfile
         End Try
     End Sub
 
+    ''' <summary>Add while properties are left to assign, Remove while some are assigned.</summary>
+    Private Sub EnableDisableBtn()
+        cmdAdd.Enabled = gvAvailProp.RowCount > 0
+        cmdAddAll.Enabled = gvAvailProp.RowCount > 0
+        cmdRemove.Enabled = gvAssgProp.RowCount > 0
+        cmdRemoveAll.Enabled = gvAssgProp.RowCount > 0
+    End Sub
+
     Private Sub cmdAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAdd.Click
         Try
             AddProperty(0)
@@ -281,4 +289,128 @@ Partial Public Class frmAddProfile
     Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
         Save_Data()
     End Sub
+
+    ''' <summary>
+    ''' Saves the profile through the procedures the web manager uses for the same form: ADDPROFILE
+    ''' for a new one, UPDATEPROFILE and ADDUPDATEPROFILEPROPMAP for an existing one. The assigned
+    ''' indexes go as lists joined and ended with strProfile_Sep, one entry a grid row: ids, default
+    ''' values, required flags and the order; the external rules of dt_exttable likewise.
+    ''' </summary>
+    Private Sub Save_Data()
+        Try
+            gvAssgProp.PostEditor()
+            gvAssgProp.UpdateCurrentRow()
+            If txtProfile.Text.Trim = "" Then
+                XtraMessageBox.Show(Message("PF1"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                txtProfile.Focus()
+                Exit Sub
+            End If
+            If gvAssgProp.RowCount = 0 Then
+                XtraMessageBox.Show(Message("PF2"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Exit Sub
+            End If
+            If txtProfile.Text.Trim.ToUpper <> org_profname.ToUpper AndAlso
+                CInt(objDB.cmdExecuteScalar("SELECT COUNT(*) FROM PROFILE WHERE UPPER(PROFILENAME)=N'" & Replace(txtProfile.Text.Trim.ToUpper, "'", "''") & "'", False)) > 0 Then
+                XtraMessageBox.Show(Message("PF3"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                txtProfile.Focus()
+                Exit Sub
+            End If
+
+            Dim sep As String = strProfile_Sep
+            Dim ids, vals, reqs, seqs, news As String
+            ids = "" : vals = "" : reqs = "" : seqs = "" : news = ""
+            Dim current As New ArrayList
+            For i As Integer = 0 To gvAssgProp.RowCount - 1
+                Dim pid As String = CStr(gvAssgProp.GetRowCellValue(i, "PROPERTYID"))
+                Dim defVal As Object = gvAssgProp.GetRowCellValue(i, "DEFAULT VALUE")
+                Dim strVal As String = ""
+                If defVal IsNot Nothing AndAlso Not IsDBNull(defVal) Then
+                    strVal = If(TypeOf defVal Is Date, Format(CDate(defVal), "MM/dd/yyyy"), defVal.ToString.Trim)
+                End If
+                Dim req As Object = gvAssgProp.GetRowCellValue(i, "REQUIRED FIELD")
+                current.Add(pid)
+                ids &= pid & sep
+                vals &= strVal & sep
+                reqs &= If(req IsNot Nothing AndAlso Not IsDBNull(req) AndAlso CBool(req), "1", "0") & sep
+                seqs &= CStr(i + 1) & sep
+                news &= If(arrOld IsNot Nothing AndAlso arrOld.Contains(pid), "0", "1") & sep
+            Next
+
+            Dim extType, extProps, extDepends, extQuery, extLookup, extDsn, extCols, extIds, extRelation As String
+            extType = "" : extProps = "" : extDepends = "" : extQuery = "" : extLookup = "" : extDsn = "" : extCols = "" : extIds = "" : extRelation = ""
+            For Each r As DataRow In dt_exttable.Rows
+                extType &= r("INDEXTYPE").ToString.Trim & sep
+                extProps &= r("PROPERTYIDS").ToString.Trim & sep
+                extDepends &= r("DEPENDENTON").ToString.Trim & sep
+                extQuery &= r("QUERY").ToString.Trim & sep
+                extLookup &= r("LOOKUP").ToString.Trim & sep
+                extDsn &= r("DSNNAME").ToString.Trim & sep
+                extCols &= r("COLUMN_LIST").ToString.Trim & sep
+                extIds &= r("ID").ToString.Trim & sep
+                extRelation &= If(r("INDEXRELATION").ToString.Trim.ToUpper = "TRUE", "1", "0") & sep
+            Next
+            Dim hasExt As Boolean = dt_exttable.Rows.Count > 0
+
+            ' The filename mapping rows, and the ones removed since the form opened.
+            Dim mapTo, mapFormat, mapFormatName, mapIds, mapLocked, mapRemoved As String
+            mapTo = "" : mapFormat = "" : mapFormatName = "" : mapIds = "" : mapLocked = "" : mapRemoved = ""
+            Dim keptMaps As New ArrayList
+            For Each r As DataRow In dtprofMap.Rows
+                mapTo &= r("MAPPEDTO").ToString & sep
+                mapFormat &= r("FORMAT").ToString & sep
+                mapFormatName &= r("FORMATNAME").ToString & sep
+                mapIds &= r("MAPID").ToString & sep
+                mapLocked &= If(r("LOCKED").ToString.ToUpper = "TRUE", "1", "0") & sep
+                keptMaps.Add(r("MAPID").ToString)
+            Next
+            If arrOldMapid IsNot Nothing Then
+                For Each m As Object In arrOldMapid
+                    If Not keptMaps.Contains(m.ToString) Then mapRemoved &= m.ToString & sep
+                Next
+            End If
+            Dim hasMap As Boolean = dtprofMap.Rows.Count > 0 OrElse mapRemoved <> ""
+
+            Dim names As New ArrayList
+            Dim values As New ArrayList
+            If intSaveMode = 0 Then
+                names.AddRange({"PFID", "PFNAME", "PFDESC", "PRID", "PRVAL", "PRREQ", "PRSEQ", "ISEXTERNAL", "EXPROID", "EXDEPENDENTON", "EXQUERY", "EXLOOKUP", "DSNNAME", "COLNAME",
+                                "MAPPEDTO", "FORMAT", "FORMATNAME", "MAPID", "LOCKED", "MAPIDREMOVE", "ISLIVEPROF", "INDEXRELATION"})
+                values.AddRange({"-1", txtProfile.Text.Trim, txtDescr.Text.Trim, ids, vals, reqs, seqs,
+                                 If(hasExt, extType, ""), NullIf(hasExt, extProps), NullIf(hasExt, extDepends), NullIf(hasExt, extQuery), NullIf(hasExt, extLookup), NullIf(hasExt, extDsn), NullIf(hasExt, extCols),
+                                 NullIf(hasMap, mapTo), NullIf(hasMap, mapFormat), NullIf(hasMap, mapFormatName), NullIf(hasMap, mapIds), NullIf(hasMap, mapLocked), NullIf(mapRemoved <> "", mapRemoved),
+                                 False, If(hasExt, extRelation, CObj(False))})
+                objDB.storeProcedureNonQuery("ADDPROFILE", names, values)
+                PropAdded = True
+            Else
+                Dim removed As String = ""
+                If arrOld IsNot Nothing Then
+                    For Each p As Object In arrOld
+                        If Not current.Contains(p) Then removed &= p.ToString & sep
+                    Next
+                End If
+                If removed = "" Then removed = sep
+                names.AddRange({"PFID", "PFNAME", "PFDESC", "PRNID", "PRNVAL", "PRNREQ", "PRNSEQ", "PRNNEW", "BLNFLUP", "PRDID",
+                                "ISEXTERNAL", "EXPROID", "EXDEPENDENTON", "EXQUERY", "EXLOOKUP", "DSNNAME", "COLNAME", "EXTIDS", "ISLIVEPROF", "INDEXRELATION"})
+                values.AddRange({strProfID, txtProfile.Text.Trim, txtDescr.Text.Trim, ids, vals, reqs, seqs, news, "0", removed,
+                                 If(hasExt, extType, ""), NullIf(hasExt, extProps), NullIf(hasExt, extDepends), NullIf(hasExt, extQuery), NullIf(hasExt, extLookup), NullIf(hasExt, extDsn), NullIf(hasExt, extCols), NullIf(hasExt, extIds),
+                                 blnisliveprofile, extRelation})
+                objDB.storeProcedureNonQuery("UPDATEPROFILE", names, values)
+                If hasMap Then
+                    objDB.storeProcedureNonQuery("ADDUPDATEPROFILEPROPMAP", New ArrayList From {"PROFILEID", "MAPPEDTO", "FORMAT", "FORMATNAME", "MAPID", "LOCKED", "MAPIDREMOVE"},
+                                                 New ArrayList From {strProfID, NullIf(dtprofMap.Rows.Count > 0, mapTo), NullIf(dtprofMap.Rows.Count > 0, mapFormat), NullIf(dtprofMap.Rows.Count > 0, mapFormatName),
+                                                                     NullIf(dtprofMap.Rows.Count > 0, mapIds), NullIf(dtprofMap.Rows.Count > 0, mapLocked), NullIf(mapRemoved <> "", mapRemoved)})
+                End If
+            End If
+            STRPROFNM_final = txtProfile.Text.Trim
+            DialogResult = DialogResult.OK
+            Close()
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If show_error = True Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Shared Function NullIf(ByVal hasValue As Boolean, ByVal value As String) As Object
+        Return If(hasValue, CObj(value), DBNull.Value)
+    End Function
 End Class

@@ -24,7 +24,7 @@ Public Class frmCertificateConfig
             LoadApplicationIcon(Me)
             fillgrid()
         Catch ex As Exception
-            WriteLogError(LogLocation.Error_File, ex)
+            WriteLogError(LogLocation.Server, ex)
         End Try
 
     End Sub
@@ -41,7 +41,7 @@ Public Class frmCertificateConfig
             System.Security.Cryptography.X509Certificates.X509Certificate2UI.DisplayCertificate(New System.Security.Cryptography.X509Certificates.X509Certificate2(crtbytes))
 
         Catch ex As Exception
-            WriteLogError(LogLocation.Error_File, ex)
+            WriteLogError(LogLocation.Server, ex)
         End Try
 
     End Sub
@@ -96,7 +96,7 @@ Public Class frmCertificateConfig
             gvCerts.Columns("COMMONNAME").OptionsColumn.AllowFocus = False
             gvCerts.Columns("EMAIL_ADD").OptionsColumn.AllowFocus = False
         Catch ex As Exception
-            WriteLogError(LogLocation.Error_File, ex)
+            WriteLogError(LogLocation.Server, ex)
         End Try
 
     End Sub
@@ -161,7 +161,7 @@ Public Class frmCertificateConfig
 
             End If
         Catch ex As Exception
-            WriteLogError(LogLocation.Error_File, ex)
+            WriteLogError(LogLocation.Server, ex)
         Finally
             ' The reload builds a fresh SELECT column, so all ticks are cleared after each revoke.
             fillgrid()
@@ -192,7 +192,7 @@ Public Class frmCertificateConfig
                 File.Delete(System.Windows.Forms.Application.StartupPath & "\DVCERTS\eu.crt")
             End If
         Catch ex As Exception
-            WriteLogError(LogLocation.Error_File, ex)
+            WriteLogError(LogLocation.Server, ex)
         End Try
     End Sub
     ''' <summary>
@@ -230,7 +230,7 @@ Public Class frmCertificateConfig
                 End If
             End If
         Catch ex As Exception
-            WriteLogError(LogLocation.Error_File, ex)
+            WriteLogError(LogLocation.Server, ex)
         End Try
     End Function
 
@@ -239,7 +239,7 @@ Public Class frmCertificateConfig
             Me.DialogResult = Windows.Forms.DialogResult.Cancel
             Me.Close()
         Catch ex As Exception
-            WriteLogError(LogLocation.Error_File, ex)
+            WriteLogError(LogLocation.Server, ex)
         End Try
     End Sub
 
@@ -255,7 +255,7 @@ Public Class frmCertificateConfig
                 Me.Close()
             End If
         Catch ex As Exception
-            WriteLogError(LogLocation.Error_File, ex)
+            WriteLogError(LogLocation.Server, ex)
         End Try
     End Sub
 End Class

@@ -61,7 +61,7 @@ Public Class frmDSNConnection
             ' WaitForExit must come before the shared-memory read, so the read sees what the
             ' helper wrote.
             Process.Start(path, param).WaitForExit()
-            Dim SharedData As Object = GalbeRio.SharedMMF.ReadObjectFromMMF(GalbeRio.SharedMMF.MapMode.Read)
+            Dim SharedData As Object = GalbeRio.SharedMMF.ReadObjectFromMMF(GalbeRio.SharedMMF.MapMode.Server)
             Dim obj As GalbeRio.MMFVariablesServer
             If SharedData Is Nothing Then
                 obj = New GalbeRio.MMFVariablesServer
@@ -181,7 +181,7 @@ Public Class frmDSNConnection
                 ' DSNDETAILS"Sales".
                 Dim param As String = "DSNDETAILS" + """" & cmbDsnList.SelectedItem.ToString & """"
                 Process.Start(path, param).WaitForExit()
-                Dim SharedData As Object = GalbeRio.SharedMMF.ReadObjectFromMMF(GalbeRio.SharedMMF.MapMode.Read)
+                Dim SharedData As Object = GalbeRio.SharedMMF.ReadObjectFromMMF(GalbeRio.SharedMMF.MapMode.Server)
                 Dim obj As GalbeRio.MMFVariablesServer
                 If SharedData Is Nothing Then
                     obj = New GalbeRio.MMFVariablesServer

@@ -84,7 +84,7 @@ Public Class frmDataExportEntry
             txtJobName.Focus()
 
         Catch ex As Exception
-            GalbeRio.WriteLogError(GalbeRio.LogLocation.UIXML, ex)
+            GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
         Finally
             OptimizeMemory()
         End Try
@@ -132,7 +132,7 @@ Public Class frmDataExportEntry
 
             Select Case OpMode
                 Case frmDataExportEntry.OpenMode.NewEntry
-                    bResult = objExp.SaveExportDataJob(SaveMode.Create, objExp)
+                    bResult = objExp.SaveExportDataJob(SaveMode.Insert, objExp)
 
                     ' The task is created only after the database save succeeds. Its name is the
                     ' prefix plus the trimmed job name, which is how delete and rename find it
@@ -141,7 +141,7 @@ Public Class frmDataExportEntry
                         CreateDataExportDailyTrigger(objExp.JOBID, DataExportJobPrefix & txtJobName.Text.Trim)
                     End If
                 Case frmDataExportEntry.OpenMode.EditEntry
-                    bResult = objExp.SaveExportDataJob(SaveMode.Modify, objExp)
+                    bResult = objExp.SaveExportDataJob(SaveMode.Update, objExp)
 
                     If bResult Then
                         ' Tag holds the name as loaded, which is the old task's name. The
@@ -159,7 +159,7 @@ Public Class frmDataExportEntry
                 Me.DialogResult = System.Windows.Forms.DialogResult.OK
             End If
         Catch ex As Exception
-            GalbeRio.WriteLogError(GalbeRio.LogLocation.UIXML, ex)
+            GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
         Finally
             OptimizeMemory()
         End Try
@@ -260,7 +260,7 @@ Public Class frmDataExportEntry
                 End If
             End Using
         Catch ex As Exception
-            GalbeRio.WriteLogError(GalbeRio.LogLocation.UIXML, ex)
+            GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
         End Try
     End Sub
 
@@ -300,7 +300,7 @@ Public Class frmDataExportEntry
 
             Return False
         Catch ex As Exception
-            GalbeRio.WriteLogError(GalbeRio.LogLocation.UIXML, ex)
+            GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
             ' A failed check counts as a duplicate, so the save is blocked rather than allowed
             ' unchecked.
             Return True
@@ -330,7 +330,7 @@ Public Class frmDataExportEntry
                 Me.DialogResult = System.Windows.Forms.DialogResult.OK
             End If
         Catch ex As Exception
-            GalbeRio.WriteLogError(GalbeRio.LogLocation.UIXML, ex)
+            GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
         Finally
             OptimizeMemory()
         End Try
@@ -365,7 +365,7 @@ Public Class frmDataExportEntry
             End If
 
         Catch ex As Exception
-            GalbeRio.WriteLogError(GalbeRio.LogLocation.UIXML, ex)
+            GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
         End Try
 
     End Sub
@@ -423,7 +423,7 @@ Public Class frmDataExportEntry
 
 
         Catch ex As Exception
-            GalbeRio.WriteLogError(GalbeRio.LogLocation.UIXML, ex)
+            GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
         End Try
     End Sub
 

@@ -50,7 +50,7 @@ Public Class frmDigitalSignSetup
         Try
             Me.DialogResult = Windows.Forms.DialogResult.Cancel
         Catch ex As Exception
-            WriteLogError(GalbeRio.ModMain.LogLocation.ClientOnly, ex)
+            WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
         End Try
     End Sub
 
@@ -64,7 +64,7 @@ Public Class frmDigitalSignSetup
             PreviImage = New Bitmap(Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(GetType(MainModule), "signSample.jpg"))
 
         Catch ex As Exception
-            WriteLogError(GalbeRio.ModMain.LogLocation.ClientOnly, ex)
+            WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
         End Try
     End Sub
 
@@ -73,7 +73,7 @@ Public Class frmDigitalSignSetup
             ' Setting DialogResult closes the form when it is shown modally.
             Me.DialogResult = Windows.Forms.DialogResult.OK
         Catch ex As Exception
-            WriteLogError(GalbeRio.ModMain.LogLocation.ClientOnly, ex)
+            WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
         End Try
     End Sub
 
@@ -88,7 +88,7 @@ Public Class frmDigitalSignSetup
                 cmbLocation.SelectedIndex = -1
             End If
         Catch ex As Exception
-            WriteLogError(GalbeRio.ModMain.LogLocation.ClientOnly, ex)
+            WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
         End Try
 
     End Sub

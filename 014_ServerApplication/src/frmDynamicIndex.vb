@@ -345,7 +345,7 @@ Public Class frmDynamicIndex
                 ' WaitForExit makes sure they exist before the read.
                 Dim oProcess_Regsvr As Process = Process.Start(PFullFIle, PFileName)
                 oProcess_Regsvr.WaitForExit()
-                Dim a As Object = SharedMMF.ReadObjectFromMMF(SharedMMF.MapMode.evmOpen) 'Reading Dataset from the MMF file.
+                Dim a As Object = SharedMMF.ReadObjectFromMMF(SharedMMF.MapMode.Server) 'Reading Dataset from the MMF file.
                 Dim PVar As GalbeRio.MMFVariablesServer = CType(a, GalbeRio.MMFVariablesServer)
                 ' The result alternates key and value, so even indexes are keys and the next index
                 ' holds the value.

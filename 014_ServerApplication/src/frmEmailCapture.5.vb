@@ -276,7 +276,7 @@ Partial Public Class frmEmailCapture
 
             ' INTID 1 with a null EMAILCAPTUREID creates a record. INTID 2 with cId updates an
             ' existing one.
-            If mode = FileOpenMode.CREATE Then
+            If mode = FileOpenMode.ADD Then
                 fldList.Add("INTID")
                 valList.Add(1)
                 fldList.Add("EMAILCAPTUREID")
@@ -295,7 +295,7 @@ Partial Public Class frmEmailCapture
             fldList.Add("ISENABLE")
             ' New captures always start enabled. An edit keeps the flag the record was loaded
             ' with.
-            If mode = FileOpenMode.CREATE Then
+            If mode = FileOpenMode.ADD Then
                 valList.Add(True)
             Else
                 valList.Add(isEnable)
@@ -365,7 +365,7 @@ Partial Public Class frmEmailCapture
             Dim catid As String = ""
             ' In create mode each rule contributes a "0," placeholder, so three rules give
             ' "0,0,0,". In edit mode the rule ids are listed instead, for example "12,15,".
-            If mode = FileOpenMode.CREATE Then
+            If mode = FileOpenMode.ADD Then
                 If rmode = RuleOpenMode.ADD Then
                     For i As Integer = 0 To emailCaptureRulesList.Count - 1
                         If catid = "" Then

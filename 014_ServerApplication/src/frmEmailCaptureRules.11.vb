@@ -167,7 +167,7 @@ Partial Public Class frmEmailCaptureRules
                     lkpattachmen_fil.Properties.DropDownRows = 7
                 End If
                 ' A new rule preselects the email profile, or an empty value when none is found.
-                If rmode = RuleOpenMode.AddNew Then
+                If rmode = RuleOpenMode.ADD Then
                     Dim query As DataTable = Dt
                     Dim result = (From n In query
                                   Where n("PROFILENAME") = My.Resources.EmailCapture_EmailProfile.Replace("'", "''")).Select(Function(n) n)

@@ -66,7 +66,7 @@ Partial Public Class frmEmailCaptureRules
                     Exit Sub
                 End If
             End If
-            If rmode = RuleOpenMode.NEW_RECORD Then
+            If rmode = RuleOpenMode.ADD Then
                 emailRule = New EmailCaptureRulesList
                 ' Only new rules take ruleFillingId; an existing rule keeps its own.
                 emailRule.RuleFillingID = ruleFillingId
@@ -80,7 +80,7 @@ Partial Public Class frmEmailCaptureRules
             ' Index 0 means every criterion must match; any other index means any one can.
             emailRule.MatchAllRules = IIf(rdgRules.SelectedIndex = 0, True, False)
 
-            If (rmode = RuleOpenMode.NEW_RECORD) Then
+            If (rmode = RuleOpenMode.ADD) Then
                 ' New rules start with status False.
                 emailRule.RuleStatus = False
             Else

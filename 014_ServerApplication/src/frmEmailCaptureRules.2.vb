@@ -85,7 +85,7 @@ Partial Public Class frmEmailCaptureRules
         ' For a new rule the passed rule is ignored and the field keeps the empty
         ' EmailCaptureRulesList it was created with, so a new rule always starts blank. Me is
         ' required because the parameter has the same name as the field.
-        If ruleMode <> RuleOpenMode.NewRule Then
+        If ruleMode <> RuleOpenMode.ADD Then
             Me.emailRule = emailRule
         End If
     End Sub

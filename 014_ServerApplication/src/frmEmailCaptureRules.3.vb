@@ -44,7 +44,7 @@ Partial Public Class frmEmailCaptureRules
             barAttachment.Visibility = DevExpress.XtraBars.BarItemVisibility.Never
             ' A new rule starts with one blank condition row and capture-all checked. The
             ' file-name inputs stay disabled.
-            If (CType(rmode, RuleOpenMode) = RuleOpenMode.newRule) Then
+            If (CType(rmode, RuleOpenMode) = RuleOpenMode.ADD) Then
                 r = dt.NewRow
                 dt.Rows.Add(r)
 
@@ -407,7 +407,7 @@ Partial Public Class frmEmailCaptureRules
                         lkpprofile.Properties.DropDownRows = 7
                     End If
 
-                    If CType(rmode, RuleOpenMode) = RuleOpenMode.newRule Then
+                    If CType(rmode, RuleOpenMode) = RuleOpenMode.ADD Then
                         Dim drFirstProfile() As DataRow = (From row As DataRow In dt_Profile Where row.Item("DEFAULTPROFILE") = "True" And row.Item("PROFILEID") <> "" Select row).ToArray
                         If drFirstProfile.Count > 0 Then
                             Dim strProfile As String = CStr(drFirstProfile(0)("PROFILEID"))

@@ -25,7 +25,7 @@ Partial Public Class frmEmailCaptureRules
                 ckbEmbededEmail.Enabled = True
                 ' Embedding defaults to on only for a new rule. An edited rule keeps its saved
                 ' choice.
-                If rmode = RuleOpenMode.NEW1 Then
+                If rmode = RuleOpenMode.ADD Then
                     ckbEmbededEmail.Checked = True
                 End If
 
@@ -98,7 +98,7 @@ Partial Public Class frmEmailCaptureRules
             Else
                 ' A new rule's name must differ from every existing rule name. The match is exact
                 ' and case-sensitive on the trimmed text.
-                If rmode = RuleOpenMode.NEW1 Then
+                If rmode = RuleOpenMode.ADD Then
                     For intRule As Integer = 0 To listOFRules.Count - 1
                         If listOFRules(intRule).RuleName = txtRuleName.Text.Trim Then
                             XtraMessageBox.Show(Message("EMR2"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)

@@ -352,6 +352,36 @@ Partial Public Class frmServer
         End Try
     End Sub
 
+    ''' <summary>Restart of the focused service row: its own stop, then its own start.</summary>
+    Private Sub btnRestart_Click(ByVal sender As Object, ByVal e As EventArgs)
+        btnStop_Click(sender, e)
+        btnStart_Click(sender, e)
+    End Sub
+
+    ''' <summary>The Start/Stop/Restart all buttons and tray items: every service, then the grid, tray icon and tabs.</summary>
+    Private Sub StartAllServices()
+        WaitCursor()
+        Start_Service(Service.All)
+        ServiceControll()
+        RefreshIcon()
+        showtab_change(strConnectMode <> 3, "SERVER")
+        DefaultCursorSB()
+    End Sub
+
+    Private Sub StopAllServices()
+        WaitCursor()
+        Stop_Service(Service.All, False)
+        ServiceControll()
+        RefreshIcon()
+        showtab_change(False, "SERVER")
+        DefaultCursorSB()
+    End Sub
+
+    Private Sub RestartAllServices()
+        StopAllServices()
+        StartAllServices()
+    End Sub
+
     Private Sub btnStopAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnStopAll.Click
         Try
             StopAllServices()

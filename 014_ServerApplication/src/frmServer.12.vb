@@ -482,6 +482,28 @@ Partial Public Class frmServer
     ''' own Try, so a failure with one still tries the other. Errors are only logged. srv is
     ''' left on the DVSBSA connection.
     ''' </summary>
+    ''' <summary>
+    ''' Keeps the backup files whose names the backup writes: "dd-MMM-yyyy HH.mm.bak", with an
+    ''' optional "_n"/"_nn" stripe suffix.
+    ''' </summary>
+    Private Function RemoveInvalidFilesFromBackupLoaction(ByVal filename As Array) As ArrayList
+        Dim alFileList As New ArrayList
+        Try
+            For i As Integer = 0 To filename.Length - 1
+                Dim strfileName As String = filename(i).ToString.Split("\").Last
+                If strfileName.ToUpper.EndsWith(".BAK") Then
+                    Dim strLen As Integer = strfileName.Length
+                    If (strLen = 21 Or strLen = 23 Or strLen = 24) And strfileName.Split(" "c).Length - 1 = 1 And strfileName.Split("-"c).Length - 1 = 2 And strfileName.Split("."c).Length - 1 = 2 Then
+                        alFileList.Add(filename(i))
+                    End If
+                End If
+            Next
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+        End Try
+        Return alFileList
+    End Function
+
     Private Sub srvconnection()
 
         Try

@@ -280,6 +280,57 @@ Partial Public Class frmServer
 #Region "Location Change"
     Dim docsPath As String
     Dim blnDocsExists As Boolean
+    ''' <summary>Repository folder read from the registry when the Repository tab is filled.</summary>
+    Dim RepoLocation As String
+
+    ''' <summary>
+    ''' Moves the repository ("DVSB Data" with its database files) from strdocs into newPath: the
+    ''' services stop, the database is detached, the folder is copied and the database attached
+    ''' from the new place, which docsPath then holds. chkCopyEroor (copy done), blnDBExists
+    ''' (attached) and blnMoverepositoryMessage (moved) tell cmdRepLocation_Click how to go on.
+    ''' </summary>
+    Private Sub moverepository(ByVal newPath As String, ByVal docsExists As Boolean)
+        Dim target As String = newPath.TrimEnd("\"c) & "\DVSB Data"
+        blnMoverepositoryMessage = False
+        Try
+            Stop_Service(Service.All, False)
+            dbDetach(False)
+            blnCopyRepException = False
+            chkCopyEroor = Not copyDirectory(strdocs, target)
+            If Not chkCopyEroor Then Exit Sub
+            blnDBExists = dbAtach(sqlInstanceName, SApwd, target, "MAIN", dbUserName)
+            If blnDBExists Then
+                docsPath = target
+                blnMoverepositoryMessage = True
+            End If
+        Catch ex As Exception
+            chkCopyEroor = False
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>Attaches the database again from the repository at strPath (the old one after a failed move).</summary>
+    Private Sub Docsdbattach(ByVal strPath As String)
+        If Not dbAtach(sqlInstanceName, SApwd, strPath, "MAIN", dbUserName) Then WriteLogServer("Database not attached from " & strPath)
+    End Sub
+
+    ''' <summary>
+    ''' After a move, gives the database the server collation read before it (preCollation) when
+    ''' the two differ. False when that fails.
+    ''' </summary>
+    Private Function changeColation() As Boolean
+        Try
+            objDB = New DBOperation.clsSQLDBOperation(connectionString)
+            postCollation = CStr(objDB.cmdExecuteScalar("SELECT DATABASEPROPERTYEX(DB_NAME(), 'Collation') SQLCollation", False))
+            If preCollation = "" OrElse preCollation = postCollation Then Return True
+            objDB.cmdExecuteNonQuery("DECLARE @S NVARCHAR(400) = N'ALTER DATABASE ' + QUOTENAME(DB_NAME()) + N' COLLATE ' + @COLLATION; EXEC (@S)", New ArrayList From {"COLLATION"}, New ArrayList From {preCollation})
+            Return True
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            Return False
+        End Try
+    End Function
 
     ''' <summary>
     ''' This event is performed After Click on Docs Location path
@@ -342,7 +393,7 @@ Partial Public Class frmServer
                         Exit Sub
                     End If
                     Dim driveType As String
-                    driveType = GetDriveType(docsPath.Substring(0, 2))
+                    driveType = MainModule.GetDriveType(docsPath.Substring(0, 2))
                     ' Only drive type codes "2" and "3" are accepted. Code "4" gets the same
                     ' message as a UNC path, and any other code gets SE2.
                     If driveType = "3" OrElse driveType = "2" Then
@@ -474,10 +525,10 @@ Partial Public Class frmServer
                 XtraMessageBox.Show(Message("ER2"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Finally
                 ' This Finally also runs on the Exit Sub paths inside this Try, so the wait dialog
-                ' is closed and Repository and RefreshIcon run after every outcome past the folder
+                ' is closed and DefaultSetting and RefreshIcon run after every outcome past the folder
                 ' checks.
                 If connWait IsNot Nothing Then connWait.Dispose()
-                Call Repository()
+                Call DefaultSetting()
                 Call RefreshIcon()
             End Try
 

@@ -46,13 +46,13 @@ Partial Public Class frmServer
     Private exception_flag As Boolean = False
     Dim dtstart As New RepositoryItemDateEdit
     Dim dtEnd As New RepositoryItemDateEdit
-    Dim dvpNotifyIcon As New NotifyIcon()
+    Friend WithEvents dvpNotifyIcon As New NotifyIcon()
     Dim blnBkSets As Boolean = False
     Dim fireRestart As Boolean = False
-    Private chk As New RepositoryItemCheckEdit
-    Private rephypDigCert As New RepositoryItemHyperLinkEdit
-    Private rephypSetTask As New RepositoryItemHyperLinkEdit
-    Dim repRunAt As New RepositoryItemTextEdit, repStatus As New RepositoryItemTextEdit
+    Public WithEvents chk As New RepositoryItemCheckEdit
+    Private WithEvents rephypDigCert As New RepositoryItemHyperLinkEdit
+    Private WithEvents rephypSetTask As New RepositoryItemHyperLinkEdit
+    Private WithEvents repRunAt As New RepositoryItemTextEdit, repStatus As New RepositoryItemTextEdit
     Private scaleFactor As Double = 1
     Dim blnShowUserDefaults As Boolean = False
 
@@ -67,6 +67,7 @@ Partial Public Class frmServer
     ''' </summary>
     Dim SERVICE_WIN32_OWN_PROCESS As Integer = &H10
     Dim SERVICE_ERROR_NORMAL As Integer = &H1
+    Dim STANDARD_RIGHTS_REQUIRED As Integer = &HF0000
     Dim SERVICE_QUERY_CONFIG As Integer = &H1
     Dim SERVICE_CHANGE_CONFIG As Integer = &H2
     Dim SERVICE_QUERY_STATUS As Integer = &H4
@@ -310,6 +311,9 @@ Partial Public Class frmServer
             MessageBox.Show(ex.ToString())
         End Try
     End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
 
     'Form overrides dispose to clean up the component list.
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)

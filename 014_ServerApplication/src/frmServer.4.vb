@@ -19,17 +19,11 @@ Imports Chilkat
 Partial Public Class frmServer
     Inherits DevExpress.XtraEditors.XtraForm
 
-    Friend WithEvents dvpNotifyIcon As System.Windows.Forms.NotifyIcon
-    Public WithEvents chk As DevExpress.XtraEditors.Repository.RepositoryItemCheckEdit
-    Private WithEvents rephypDigCert As DevExpress.XtraEditors.Repository.RepositoryItemHyperLinkEdit
-    Private WithEvents rephypSetTask As DevExpress.XtraEditors.Repository.RepositoryItemHyperLinkEdit
-    Private WithEvents repRunAt As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
-    Private WithEvents repStatus As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
 
     Dim blnExit As Boolean
     Public frmRecords As RecordManagement.ClsRecordMgt
 
-    Private Sub frmServer_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub frmServer_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
 
             LoadApplicationIcon(Me)

@@ -23,6 +23,7 @@ Imports DevExpress.XtraBars.Docking2010
 
 Partial Public Class frmServer
     Inherits DevExpress.XtraEditors.XtraForm
+    Private Declare Function ShowWindow Lib "user32" (ByVal hWnd As Integer, ByVal nCmdShow As Integer) As Boolean
 
     ''' <summary>
     ''' Saves the OCRVerNot flag before the user answers the prompts, so choosing No or cancelling
@@ -102,6 +103,27 @@ Partial Public Class frmServer
         End Try
 
     End Sub
+    Dim dsProfile, dsProperty As DataSet
+
+    ''' <summary>
+    ''' OCR licence state as Display_OCR shows it: activated (status3) with a valid OCR key, trial
+    ''' (status1) while the trial page count Opcnt is under 100, else not activated (status2).
+    ''' </summary>
+    Private Function OCR_Status() As String
+        Try
+            Dim key As String = CStr(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("OCRKEY"))
+            If key <> "" Then
+                key = DecryptString(key, CpuId, False)
+                If key IsNot Nothing AndAlso key.Length >= 25 AndAlso ValidateKeyOCR(key.Substring(0, 5), key.Substring(5, 5), key.Substring(10, 5), key.Substring(15, 5), key.Substring(20, 5)) Then Return My.Resources.frmServer_OCR_status3
+            End If
+            Dim used As String = DecryptString(CStr(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("Opcnt")), "", False)
+            If used IsNot Nothing AndAlso Val(used) < 100 Then Return My.Resources.frmServer_OCR_status1
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+        End Try
+        Return My.Resources.frmServer_OCR_status2
+    End Function
+
     Sub Display_OCR()
         Try
 

@@ -52,6 +52,80 @@ Partial Public Class frmServer
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Tray menu of the tray-only mode (ConnMode.Logoff): the window stays closed until a login,
+    ''' so Open gives way to the log-in item.
+    ''' </summary>
+    Private Sub NotifyIconMenu()
+        Try
+            popOpen.Enabled = False
+            popLogOutIn.Caption = My.Resources.frmServer_popLogOutIn_Caption
+            popLogOutIn.Visibility = DevExpress.XtraBars.BarItemVisibility.Always
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error = True Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>Tray icon: a right click opens the tray menu, a double click the window.</summary>
+    Private Sub dvpNotifyIcon_MouseUp(sender As Object, e As MouseEventArgs) Handles dvpNotifyIcon.MouseUp
+        If e.Button = MouseButtons.Right Then popGuardMenu.ShowPopup(Control.MousePosition)
+    End Sub
+
+    Private Sub dvpNotifyIcon_DoubleClick(sender As Object, e As EventArgs) Handles dvpNotifyIcon.DoubleClick
+        popOpen_ItemClick(sender, Nothing)
+    End Sub
+
+    ''' <summary>Shows the window again; not in the tray-only mode, where Open is off.</summary>
+    Private Sub popOpen_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles popOpen.ItemClick
+        If Not popOpen.Enabled Then Exit Sub
+        Me.Visible = True
+        If Me.WindowState = FormWindowState.Minimized Then Me.WindowState = FormWindowState.Normal
+        Me.Activate()
+    End Sub
+
+    Private Sub popExit_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles popExit.ItemClick
+        blnExit = True
+        dvpNotifyIcon.Visible = False
+        Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Shows the licence state on the Licensing tab from what IsRegister, UserCount and the
+    ''' activation left in MainModule. strMode "OA" is the OCR key, whose labels frmActivation sets.
+    ''' </summary>
+    Public Sub Licensekey(ByVal strMode As String)
+        Try
+            If strMode = "OA" Then Exit Sub
+            lblDays.Visible = blnTrail
+            lblDaysRemaing.Visible = blnTrail
+            lblDaysRemaing.Text = CStr(leftDays)
+            lblLicenseKey.Text = If(blnTrail, "", strDecryptedKey)
+            lblTotalUser.Text = CStr(strNoOfUsers)
+            lblTotExtUser.Text = CStr(strNoOfUsers_External)
+            lblTotRoUser.Text = CStr(strNoOfUsers_ReadOnly)
+            lblConcUserCount.Text = CStr(strNoOfUsers_Conc)
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error = True Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' After the first start of the OCR service (the caller has set the OCRService flag), the OCR
+    ''' tab shows the service as on; its change handler is kept from running again.
+    ''' </summary>
+    Private Sub Enable_OCRService()
+        Try
+            rgOCRService.Properties.LockEvents()
+            rgOCRService.SelectedIndex = 0
+            rgOCRService.Properties.UnLockEvents()
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error = True Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
     ' 26-04-2016
     ' code optimization on refresh icon
     Public Sub RefreshIcon()

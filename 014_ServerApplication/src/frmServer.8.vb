@@ -8,6 +8,9 @@ Imports DevExpress.XtraPrintingLinks
 Partial Public Class frmServer
     Inherits DevExpress.XtraEditors.XtraForm
 
+    ''' <summary>The view of the grid being printed by Grid_Print.</summary>
+    Private dv As DevExpress.XtraGrid.Views.Grid.GridView
+
     ''' <summary>
     ''' Builds a print preview for the grid, styled by the report kind named at the start of
     ''' strHeaderCaption. Statistics kinds add a pie chart and a bar chart bound to the same data as

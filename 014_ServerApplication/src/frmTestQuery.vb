@@ -136,7 +136,7 @@ Public Class frmTestQuery
         Catch ex As Exception
             WriteLogServer(ex.ToString)
             If show_error Then MessageBox.Show(ex.ToString)
-            XtraMessageBox.Show(Message("ES8") & vbNewLine & ex.Message, strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+            DevExpress.XtraEditors.XtraMessageBox.Show(Message("ES8") & vbNewLine & ex.Message, strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
             strQuery = tempQuery
             If ex.Message.ToString.ToUpper(Cl_En).Contains(My.Resources.Resources.TEST_LoginFailed) Then
                 deleteLinkedServer(SerName)

@@ -321,7 +321,7 @@ Partial Friend Class frmWatchFolderWizard
         Catch ex As Exception
             ' An exception here, such as StrValue being Nothing at StartsWith, leaves the result
             ' at its default of False.
-            If MainModule.Show_Error = True Then MsgBox(ex.ToString)
+            If GalbeRio.ModMain.show_error = True Then MsgBox(ex.ToString)
         End Try
     End Function
 

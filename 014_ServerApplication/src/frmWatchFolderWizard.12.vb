@@ -11,7 +11,6 @@ Imports System.ComponentModel
 Partial Class frmWatchFolderWizard
     Inherits DevExpress.XtraEditors.XtraForm
 
-    Dim reptxt_readonly As RepositoryItemTextEdit
 
     Private Sub gvIndexMapped_CustomRowCellEdit(sender As Object, e As CustomRowCellEditEventArgs) Handles gvIndexMapped.CustomRowCellEdit
         Try

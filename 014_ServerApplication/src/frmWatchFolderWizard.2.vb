@@ -22,10 +22,6 @@ Partial Class frmWatchFolderWizard
     Dim dslkp As DataSet = New DataSet
     Dim blneditpath As Boolean = False
     Dim dte As RepositoryItemDateEdit = New RepositoryItemDateEdit()
-    Dim lkpIndexmapped As RepositoryItemLookUpEdit = New RepositoryItemLookUpEdit()
-    Dim lkpIndexFormat As RepositoryItemGridLookUpEdit = New RepositoryItemGridLookUpEdit()
-    Dim lkpIndexFormat_NUM As RepositoryItemGridLookUpEdit = New RepositoryItemGridLookUpEdit()
-    Dim reptxt_readonly = New RepositoryItemTextEdit()
     Dim arrEmail As ArrayList = New ArrayList
 
     Public Sub New()

@@ -12,9 +12,9 @@ Partial Friend Class frmWatchFolderWizard
 
     Private WithEvents frmOV As OpenVault.frmOpenvault
 
-    Private WithEvents lkpIndexmapped As DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit
-    Private WithEvents lkpIndexFormat As DevExpress.XtraEditors.Repository.RepositoryItemGridLookUpEdit
-    Private WithEvents lkpIndexFormat_NUM As DevExpress.XtraEditors.Repository.RepositoryItemGridLookUpEdit
+    Private WithEvents lkpIndexmapped As New DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit
+    Private WithEvents lkpIndexFormat As New DevExpress.XtraEditors.Repository.RepositoryItemGridLookUpEdit
+    Private WithEvents lkpIndexFormat_NUM As New DevExpress.XtraEditors.Repository.RepositoryItemGridLookUpEdit
 
     ''' <summary>
     ''' Builds the lookup sources for the date and number format editors. Both format columns in
@@ -333,7 +333,7 @@ Partial Friend Class frmWatchFolderWizard
                             txtwatchfolderpath.Text = ""
                             Exit Sub
                         End If
-                    ElseIf CStr(GetDriveType(folderBrowserDialog.SelectedPath.ToString().Substring(0, 2))) = "4" Then
+                    ElseIf CStr(MainModule.GetDriveType(folderBrowserDialog.SelectedPath.ToString().Substring(0, 2))) = "4" Then
                         If getServiceLogon("MelranexJobs") = "LocalSystem" Then
                             XtraMessageBox.Show(String.Format(Message("WF10"), vbCrLf, vbCrLf), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
                             txtwatchfolderpath.Text = ""

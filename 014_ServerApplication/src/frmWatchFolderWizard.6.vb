@@ -195,7 +195,7 @@ Partial Friend Class frmWatchFolderWizard
             End If
         Catch ex As Exception
             WriteLogServer(ex.ToString)
-            If MainModule.Show_Error Then MessageBox.Show(ex.ToString)
+            If GalbeRio.ModMain.show_error Then MessageBox.Show(ex.ToString)
         End Try
     End Sub
 
@@ -251,7 +251,7 @@ Partial Friend Class frmWatchFolderWizard
             Me.lstAssignUser.ImageIndexMember = "Icon"
         Catch ex As Exception
             WriteLogServer(ex.ToString)
-            If MainModule.Show_Error Then MessageBox.Show(ex.ToString)
+            If GalbeRio.ModMain.show_error Then MessageBox.Show(ex.ToString)
         End Try
     End Sub
 
@@ -283,7 +283,7 @@ Partial Friend Class frmWatchFolderWizard
             End If
         Catch ex As Exception
             WriteLogServer(ex.ToString)
-            If MainModule.Show_Error Then MessageBox.Show(ex.ToString)
+            If GalbeRio.ModMain.show_error Then MessageBox.Show(ex.ToString)
         End Try
     End Sub
 
@@ -307,7 +307,7 @@ Partial Friend Class frmWatchFolderWizard
             End If
         Catch ex As Exception
             WriteLogServer(ex.ToString)
-            If MainModule.Show_Error Then MessageBox.Show(ex.ToString)
+            If GalbeRio.ModMain.show_error Then MessageBox.Show(ex.ToString)
         End Try
     End Sub
     Private Sub gvProperty_CustomRowCellEditForEditing(ByVal sender As System.Object, ByVal e As DevExpress.XtraGrid.Views.Grid.CustomRowCellEditEventArgs) Handles gvProperty.CustomRowCellEditForEditing

@@ -8,16 +8,6 @@ Partial Friend Class frmWatchFolderWizard
     'for networkdrive mapped
 
 #Region "Network Drive According to User"
-    ''' <summary>
-    ''' ANSI entry point; the share path comes back in the StringBuilder, and cbRemoteName carries
-    ''' the buffer size.
-    ''' </summary>
-    Private Declare Function WNetGetConnection Lib "mpr.dll" _
-                           Alias "WNetGetConnectionA" _
-                           (ByVal lpszLocalName As String, _
-                           ByVal lpszRemoteName As StringBuilder, _
-                           ByRef cbRemoteName As Integer) _
-                           As Integer
 
     Private Const ERROR_BAD_DEVICE As Long = 1200
     Private Const ERROR_CONNECTION_UNAVAIL As Long = 1201

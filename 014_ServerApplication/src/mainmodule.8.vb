@@ -17,6 +17,20 @@ Partial Module MainModule
 
     Private mySearcher As DirectorySearcher
     Public ADDomain, ADServer, ADUser, ADPassword As String
+    ''' <summary>Reads the Active Directory settings (GETADSETTINGSDATA) into ADDomain, ADServer, ADUser and ADPassword; with several rows the last wins.</summary>
+    Public Sub ADGetData()
+        Try
+            Dim dtADsettings As DataTable = objDB.storeProcedureDataTable("GETADSETTINGSDATA", New ArrayList, New ArrayList, Nothing)
+            For i As Integer = 0 To dtADsettings.Rows.Count - 1
+                ADDomain = dtADsettings.Rows(i)("ADDOMAIN").ToString
+                ADServer = dtADsettings.Rows(i)("ADSERVER").ToString
+                ADUser = dtADsettings.Rows(i)("ADUSER").ToString
+                ADPassword = dtADsettings.Rows(i)("ADPASSWORD").ToString
+            Next
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+        End Try
+    End Sub
 
     ''' <summary>
     ''' The searcher is returned through the ByRef parameter and is only usable when the function
@@ -543,6 +557,7 @@ Partial Module MainModule
         Catch ex As Exception
         End Try
     End Sub
+    Private Declare Auto Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal procHandle As IntPtr, ByVal min As Int32, ByVal max As Int32) As Boolean
     Public Sub OptimizeMemory()
         Try
             ' Passing -1 for both sizes asks Windows to trim this process's working set. Pages are

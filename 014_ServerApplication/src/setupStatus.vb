@@ -1040,9 +1040,9 @@ Public Class setupStatus
                 objFileStream.Close()
                 objFileStream.Dispose()
 
-                ParameterName.Add("OPERATION") : ParameterValue.Add("IMPORT") : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.VarChar) : Size.Add(10)
-                ParameterName.Add("FILE_STATUS") : ParameterValue.Add("NEWFILE") : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.VarChar) : Size.Add(10)
-                ParameterName.Add("SRCFLID") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(15)
+                ParameterName.Add("OPERATION") : ParameterValue.Add("IMPORT") : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.VarChar) : Size.Add(10)
+                ParameterName.Add("FILE_STATUS") : ParameterValue.Add("NEWFILE") : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.VarChar) : Size.Add(10)
+                ParameterName.Add("SRCFLID") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(15)
 
                 ParameterName.Add("FID")
                 If SampleDatabase = "General" Then
@@ -1050,13 +1050,13 @@ Public Class setupStatus
                 ElseIf SampleDatabase = "Legal" Then
                     ParameterValue.Add("FD00000015")
                 End If
-                Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
-                ParameterName.Add("FNAME") : ParameterValue.Add(FileName) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(255)
-                ParameterName.Add("FDESC") : ParameterValue.Add("") : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(10)
-                ParameterName.Add("FSIZE") : ParameterValue.Add(data.Length) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Float) : Size.Add(8)
-                ParameterName.Add("UID") : ParameterValue.Add("UR0000") : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(6)
-                ParameterName.Add("VERNOTE") : ParameterValue.Add("Original file") : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(255)
-                ParameterName.Add("THUMBNAIL") : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.VarBinary)
+                Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
+                ParameterName.Add("FNAME") : ParameterValue.Add(FileName) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(255)
+                ParameterName.Add("FDESC") : ParameterValue.Add("") : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(10)
+                ParameterName.Add("FSIZE") : ParameterValue.Add(data.Length) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Float) : Size.Add(8)
+                ParameterName.Add("UID") : ParameterValue.Add("UR0000") : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(6)
+                ParameterName.Add("VERNOTE") : ParameterValue.Add("Original file") : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(255)
+                ParameterName.Add("THUMBNAIL") : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.VarBinary)
                 Dim strCreateThumbnail As String
                 strCreateThumbnail = Application.StartupPath() & "\DefaultFiles\" & FileName
                 Dim iWidth As Integer = 170
@@ -1075,18 +1075,18 @@ Public Class setupStatus
                 End If
                 Size.Add(size1)
 
-                ParameterName.Add("NOTES") : ParameterValue.Add(FDesc) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(FDesc.Length)
-                ParameterName.Add("LINKTO") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
-                ParameterName.Add("PAGECOUNT") : ParameterValue.Add(PageCount) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Int) : Size.Add(4)
-                ParameterName.Add("OCRFLAG") : ParameterValue.Add(3) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.SmallInt) : Size.Add(2)
-                ParameterName.Add("SECTIONID") : ParameterValue.Add("") : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
+                ParameterName.Add("NOTES") : ParameterValue.Add(FDesc) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(FDesc.Length)
+                ParameterName.Add("LINKTO") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
+                ParameterName.Add("PAGECOUNT") : ParameterValue.Add(PageCount) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Int) : Size.Add(4)
+                ParameterName.Add("OCRFLAG") : ParameterValue.Add(3) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.SmallInt) : Size.Add(2)
+                ParameterName.Add("SECTIONID") : ParameterValue.Add("") : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
                 ParameterName.Add("SEID")
                 If SampleDatabase = "General" Then
                     ParameterValue.Add("SE00000001")
                 ElseIf SampleDatabase = "Legal" Then
                     ParameterValue.Add("SE00000002")
                 End If
-                Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
+                Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
 
                 ParameterName.Add("ATID")
                 If SampleDatabase = "General" Then
@@ -1094,9 +1094,9 @@ Public Class setupStatus
                 ElseIf SampleDatabase = "Legal" Then
                     ParameterValue.Add("AT00000000")
                 End If
-                Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
+                Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
 
-                ParameterName.Add("USERPROFILEDECISION") : ParameterValue.Add("1") : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
+                ParameterName.Add("USERPROFILEDECISION") : ParameterValue.Add("1") : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
 
                 ParameterName.Add("PROFILEID")
                 If SampleDatabase = "General" Then
@@ -1104,7 +1104,7 @@ Public Class setupStatus
                 ElseIf SampleDatabase = "Legal" Then
                     ParameterValue.Add("PF0003")
                 End If
-                Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(6)
+                Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(6)
 
                 ParameterName.Add("PROPERTYIDS")
 
@@ -1113,7 +1113,7 @@ Public Class setupStatus
                 ElseIf SampleDatabase = "Legal" Then
                     ParameterValue.Add("PR0007,PR0008,PR0009,PR0010,PR0011,")
                 End If
-                Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.VarChar) : Size.Add(1000)
+                Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.VarChar) : Size.Add(1000)
 
                 ParameterName.Add("PROPERTYVALS")
                 If SampleDatabase = "General" Then
@@ -1121,30 +1121,30 @@ Public Class setupStatus
                 ElseIf SampleDatabase = "Legal" Then
                     ParameterValue.Add("10001 - Melranex♠90001 - Trial Matter♠Trial Materials♠♠MelranexSystem♠")
                 End If
-                Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(1000)
-                ParameterName.Add("CREATEDDATE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.DateTime) : Size.Add(8)
-                ParameterName.Add("MODIFIEDDATE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.DateTime) : Size.Add(8)
-                ParameterName.Add("ACCESSEDDATE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.DateTime) : Size.Add(8)
-                ParameterName.Add("FILEID") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Output) : Stype.Add(SqlDbType.Char) : Size.Add(10)
+                Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(1000)
+                ParameterName.Add("CREATEDDATE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.DateTime) : Size.Add(8)
+                ParameterName.Add("MODIFIEDDATE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.DateTime) : Size.Add(8)
+                ParameterName.Add("ACCESSEDDATE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.DateTime) : Size.Add(8)
+                ParameterName.Add("FILEID") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Output) : Stype.Add(SqlDbType.Char) : Size.Add(10)
 
-                ParameterName.Add("DOCUMENT") : ParameterValue.Add(data) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.VarBinary)
+                ParameterName.Add("DOCUMENT") : ParameterValue.Add(data) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.VarBinary)
                 Dim size11 As Long = If(data IsNot Nothing, data.Length, 0)
                 Size.Add(size11)
-                ParameterName.Add("DOCUMENTTYPE") : ParameterValue.Add("0") : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(1)
+                ParameterName.Add("DOCUMENTTYPE") : ParameterValue.Add("0") : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(1)
 
-                ParameterName.Add("BASEDATE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.DateTime) : Size.Add(8)
-                ParameterName.Add("DISPOSITIONDATE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.DateTime) : Size.Add(8)
-                ParameterName.Add("SERIESID") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
+                ParameterName.Add("BASEDATE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.DateTime) : Size.Add(8)
+                ParameterName.Add("DISPOSITIONDATE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.DateTime) : Size.Add(8)
+                ParameterName.Add("SERIESID") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
 
-                ParameterName.Add("CUSTFIELDIDS") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.VarChar) : Size.Add(0)
-                ParameterName.Add("CUSTFIElDVALUES") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(0)
+                ParameterName.Add("CUSTFIELDIDS") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.VarChar) : Size.Add(0)
+                ParameterName.Add("CUSTFIElDVALUES") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(0)
 
-                ParameterName.Add("HOLDTYPE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.VarChar) : Size.Add(0)
-                ParameterName.Add("HOLDREASON") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(0)
+                ParameterName.Add("HOLDTYPE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.VarChar) : Size.Add(0)
+                ParameterName.Add("HOLDREASON") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(0)
 
-                ParameterName.Add("VOLUME") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Float) : Size.Add(0)
-                ParameterName.Add("FLAGID") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Int) : Size.Add(4)
-                ParameterName.Add("WFID") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
+                ParameterName.Add("VOLUME") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Float) : Size.Add(0)
+                ParameterName.Add("FLAGID") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Int) : Size.Add(4)
+                ParameterName.Add("WFID") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
 
                 objDB.storeProcedureNonQuery("NEWFILE", ParameterName, ParameterValue, Otype, Noutput, Stype, Size)
                 bytes = Nothing
@@ -1188,16 +1188,16 @@ Public Class setupStatus
                 objFileStream.Close()
                 objFileStream.Dispose()
 
-                ParameterName.Add("OPERATION") : ParameterValue.Add("IMPORT") : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.VarChar) : Size.Add(10)
-                ParameterName.Add("FILE_STATUS") : ParameterValue.Add("NEWFILE") : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.VarChar) : Size.Add(10)
-                ParameterName.Add("SRCFLID") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(15)
-                ParameterName.Add("FID") : ParameterValue.Add("FD00000008") : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
-                ParameterName.Add("FNAME") : ParameterValue.Add(FileName) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(255)
-                ParameterName.Add("FDESC") : ParameterValue.Add(FDesc) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(500)
-                ParameterName.Add("FSIZE") : ParameterValue.Add(data.Length) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Float) : Size.Add(8)
-                ParameterName.Add("UID") : ParameterValue.Add("UR0000") : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(6)
-                ParameterName.Add("VERNOTE") : ParameterValue.Add("Original file") : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(255)
-                ParameterName.Add("THUMBNAIL") : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.VarBinary)
+                ParameterName.Add("OPERATION") : ParameterValue.Add("IMPORT") : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.VarChar) : Size.Add(10)
+                ParameterName.Add("FILE_STATUS") : ParameterValue.Add("NEWFILE") : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.VarChar) : Size.Add(10)
+                ParameterName.Add("SRCFLID") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(15)
+                ParameterName.Add("FID") : ParameterValue.Add("FD00000008") : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
+                ParameterName.Add("FNAME") : ParameterValue.Add(FileName) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(255)
+                ParameterName.Add("FDESC") : ParameterValue.Add(FDesc) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(500)
+                ParameterName.Add("FSIZE") : ParameterValue.Add(data.Length) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Float) : Size.Add(8)
+                ParameterName.Add("UID") : ParameterValue.Add("UR0000") : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(6)
+                ParameterName.Add("VERNOTE") : ParameterValue.Add("Original file") : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(255)
+                ParameterName.Add("THUMBNAIL") : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.VarBinary)
                 Dim strCreateThumbnail As String
                 strCreateThumbnail = Application.StartupPath() & "\DefaultFiles\" & FileName
                 Dim iWidth As Integer = 170
@@ -1214,46 +1214,46 @@ Public Class setupStatus
                     size1 = 0
                 End If
                 Size.Add(size1)
-                ParameterName.Add("NOTES") : ParameterValue.Add("") : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(0)
-                ParameterName.Add("LINKTO") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
-                ParameterName.Add("PAGECOUNT") : ParameterValue.Add(PageCount) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Int) : Size.Add(4)
-                ParameterName.Add("OCRFLAG") : ParameterValue.Add(3) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.SmallInt) : Size.Add(2)
-                ParameterName.Add("SECTIONID") : ParameterValue.Add("") : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
-                ParameterName.Add("SEID") : ParameterValue.Add("SE00000004") : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
-                ParameterName.Add("ATID") : ParameterValue.Add("AT00000001") : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
-                ParameterName.Add("USERPROFILEDECISION") : ParameterValue.Add("1") : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
-                ParameterName.Add("PROFILEID") : ParameterValue.Add("PF0002") : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(6)
+                ParameterName.Add("NOTES") : ParameterValue.Add("") : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(0)
+                ParameterName.Add("LINKTO") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
+                ParameterName.Add("PAGECOUNT") : ParameterValue.Add(PageCount) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Int) : Size.Add(4)
+                ParameterName.Add("OCRFLAG") : ParameterValue.Add(3) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.SmallInt) : Size.Add(2)
+                ParameterName.Add("SECTIONID") : ParameterValue.Add("") : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
+                ParameterName.Add("SEID") : ParameterValue.Add("SE00000004") : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
+                ParameterName.Add("ATID") : ParameterValue.Add("AT00000001") : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
+                ParameterName.Add("USERPROFILEDECISION") : ParameterValue.Add("1") : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
+                ParameterName.Add("PROFILEID") : ParameterValue.Add("PF0002") : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(6)
 
                 ParameterName.Add("PROPERTYIDS")
                 ParameterValue.Add("PR0037,PR0036,PR0010,PR0002,PR0029,")
-                Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.VarChar) : Size.Add(1000)
+                Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.VarChar) : Size.Add(1000)
 
                 ParameterName.Add("PROPERTYVALS")
                 ParameterValue.Add(PropVal)
-                Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(1000)
-                ParameterName.Add("CREATEDDATE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.DateTime) : Size.Add(8)
-                ParameterName.Add("MODIFIEDDATE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.DateTime) : Size.Add(8)
-                ParameterName.Add("ACCESSEDDATE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.DateTime) : Size.Add(8)
-                ParameterName.Add("FILEID") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Output) : Stype.Add(SqlDbType.Char) : Size.Add(10)
+                Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(1000)
+                ParameterName.Add("CREATEDDATE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.DateTime) : Size.Add(8)
+                ParameterName.Add("MODIFIEDDATE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.DateTime) : Size.Add(8)
+                ParameterName.Add("ACCESSEDDATE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.DateTime) : Size.Add(8)
+                ParameterName.Add("FILEID") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Output) : Stype.Add(SqlDbType.Char) : Size.Add(10)
 
-                ParameterName.Add("DOCUMENT") : ParameterValue.Add(data) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.VarBinary)
+                ParameterName.Add("DOCUMENT") : ParameterValue.Add(data) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.VarBinary)
                 Dim size11 As Long = If(data IsNot Nothing, data.Length, 0)
                 Size.Add(size11)
-                ParameterName.Add("DOCUMENTTYPE") : ParameterValue.Add("0") : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(1)
+                ParameterName.Add("DOCUMENTTYPE") : ParameterValue.Add("0") : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(1)
 
-                ParameterName.Add("BASEDATE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.DateTime) : Size.Add(8)
-                ParameterName.Add("DISPOSITIONDATE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.DateTime) : Size.Add(8)
-                ParameterName.Add("SERIESID") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
+                ParameterName.Add("BASEDATE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.DateTime) : Size.Add(8)
+                ParameterName.Add("DISPOSITIONDATE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.DateTime) : Size.Add(8)
+                ParameterName.Add("SERIESID") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
 
-                ParameterName.Add("CUSTFIELDIDS") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.VarChar) : Size.Add(0)
-                ParameterName.Add("CUSTFIElDVALUES") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(0)
+                ParameterName.Add("CUSTFIELDIDS") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.VarChar) : Size.Add(0)
+                ParameterName.Add("CUSTFIElDVALUES") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(0)
 
-                ParameterName.Add("HOLDTYPE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.VarChar) : Size.Add(0)
-                ParameterName.Add("HOLDREASON") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(0)
+                ParameterName.Add("HOLDTYPE") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.VarChar) : Size.Add(0)
+                ParameterName.Add("HOLDREASON") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.NVarChar) : Size.Add(0)
 
-                ParameterName.Add("VOLUME") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Float) : Size.Add(0)
-                ParameterName.Add("FLAGID") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Int) : Size.Add(4)
-                ParameterName.Add("WFID") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterType.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
+                ParameterName.Add("VOLUME") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Float) : Size.Add(0)
+                ParameterName.Add("FLAGID") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Int) : Size.Add(4)
+                ParameterName.Add("WFID") : ParameterValue.Add(DBNull.Value) : Otype.Add(ParameterDirection.Input) : Stype.Add(SqlDbType.Char) : Size.Add(10)
 
                 objDB.storeProcedureNonQuery("NEWFILE", ParameterName, ParameterValue, Otype, Noutput, Stype, Size)
                 bytes = Nothing
@@ -1445,23 +1445,23 @@ Public Class setupStatus
                     JalraVex.mainmodule.ConnectionString = connectionString
 
                     Dim userAction104 = New JalraVex.MelranexWorkflow.WFUserActions() With {.ProcessID = 104, .ActionBy = "UR0007", .TransID = "TI00000106", .Comments = "Looks fine... please approve", .AttachDocsID = ""}
-                    userAction104.SaveUserAction(WFAssignType.IndividualUser, 102, WFCompletion_Cancel_Type.Complete, "SI00000104", "UR0007", "UR0004")
+                    userAction104.SaveUserAction(WFAssignType.Byuser, 102, WFCompletion_Cancel_Type.Manual, "SI00000104", "UR0007", "UR0004")
                     userAction104.Dispose()
 
                     Dim userAction108 = New JalraVex.MelranexWorkflow.WFUserActions() With {.ProcessID = 108, .ActionBy = "UR0007", .TransID = "TI00000106", .Comments = "Received in AP system", .AttachDocsID = ""}
-                    userAction108.SaveUserAction(WFAssignType.IndividualUser, 104, WFCompletion_Cancel_Type.Complete, "SI00000104", "UR0007", "UR0004")
+                    userAction108.SaveUserAction(WFAssignType.Byuser, 104, WFCompletion_Cancel_Type.Manual, "SI00000104", "UR0007", "UR0004")
                     userAction108.Dispose()
 
                     Dim userAction110 = New JalraVex.MelranexWorkflow.WFUserActions() With {.ProcessID = 110, .ActionBy = "UR0007", .TransID = "TI00000106", .Comments = "Job done and verified", .AttachDocsID = ""}
-                    userAction110.SaveUserAction(WFAssignType.IndividualUser, 105, WFCompletion_Cancel_Type.Complete, "SI00000104", "UR0007", "UR0004")
+                    userAction110.SaveUserAction(WFAssignType.Byuser, 105, WFCompletion_Cancel_Type.Manual, "SI00000104", "UR0007", "UR0004")
                     userAction110.Dispose()
 
                     Dim userAction112 = New JalraVex.MelranexWorkflow.WFUserActions() With {.ProcessID = 112, .ActionBy = "UR0004", .TransID = "TI00000108", .Comments = "received and verified. pls pay", .AttachDocsID = ""}
-                    userAction112.SaveUserAction(WFAssignType.IndividualUser, 104, WFCompletion_Cancel_Type.Complete, "SI00000105", "UR0004", "UR0002")
+                    userAction112.SaveUserAction(WFAssignType.Byuser, 104, WFCompletion_Cancel_Type.Manual, "SI00000105", "UR0004", "UR0002")
                     userAction112.Dispose()
 
                     Dim userAction113 = New JalraVex.MelranexWorkflow.WFUserActions() With {.ProcessID = 113, .ActionBy = "UR0004", .TransID = "TI00000108", .Comments = "pls pay", .AttachDocsID = ""}
-                    userAction113.SaveUserAction(WFAssignType.IndividualUser, 105, WFCompletion_Cancel_Type.Complete, "SI00000105", "UR0004", "UR0002")
+                    userAction113.SaveUserAction(WFAssignType.Byuser, 105, WFCompletion_Cancel_Type.Manual, "SI00000105", "UR0004", "UR0002")
                     userAction113.Dispose()
                 End If
             End If

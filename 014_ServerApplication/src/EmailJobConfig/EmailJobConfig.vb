@@ -381,7 +381,7 @@ Namespace EmailJobConfig
                 Dim FieldSize As New ArrayList
                 field.Add("MODE")
                 ' MODE is 0 for CREATE and 1 for every other mode.
-                If mode = EmailFileOpenMode.CREATE Then
+                If mode = EmailFileOpenMode.ADD Then
                     fieldvalue.Add(0)
                 Else
                     fieldvalue.Add(1)
@@ -391,7 +391,7 @@ Namespace EmailJobConfig
                 FieldSize.Add(4)
                 field.Add("JOBID")
                 ' A new job has no id yet, so JOBID is sent as null and the procedure assigns one.
-                If mode = EmailFileOpenMode.CREATE Then
+                If mode = EmailFileOpenMode.ADD Then
                     fieldvalue.Add(DBNull.Value)
                 Else
                     fieldvalue.Add(JobId)
@@ -508,7 +508,7 @@ Namespace EmailJobConfig
                 field.Add("LASTRUNDATE")
                 ' A new job has never run, so LASTRUNDATE is always null on create. On edit, an
                 ' empty string is also sent as null rather than as "".
-                If mode = EmailFileOpenMode.CREATE Then
+                If mode = EmailFileOpenMode.ADD Then
                     fieldvalue.Add(DBNull.Value)
                 Else
                     If Lastrundate = "" Then
