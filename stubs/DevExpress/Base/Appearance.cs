@@ -28,17 +28,19 @@ namespace DevExpress.Utils
 
     public class TextOptions
     {
-        public HorzAlignment HAlignment { get; set; }
-        public VertAlignment VAlignment { get; set; }
-        public WordWrap WordWrap { get; set; }
-        public Trimming Trimming { get; set; }
+        internal Action Changed;
+        HorzAlignment h; VertAlignment v; WordWrap w; Trimming t;
+        public HorzAlignment HAlignment { get => h; set { h = value; Changed?.Invoke(); } }
+        public VertAlignment VAlignment { get => v; set { v = value; Changed?.Invoke(); } }
+        public WordWrap WordWrap { get => w; set { w = value; Changed?.Invoke(); } }
+        public Trimming Trimming { get => t; set { t = value; Changed?.Invoke(); } }
     }
 
     public class AppearanceObject
     {
         Color back, back2, fore, border; Font font; Image image;
         public event EventHandler Changed;
-        public AppearanceObject() { }
+        public AppearanceObject() { TextOptions.Changed = OnChanged; }
         public AppearanceOptions Options { get; } = new AppearanceOptions();
         public TextOptions TextOptions { get; } = new TextOptions();
         public Color BackColor { get => back; set { back = value; Options.UseBackColor = !value.IsEmpty; OnChanged(); } }
@@ -63,19 +65,22 @@ namespace DevExpress.Utils
             GradientMode = source.GradientMode; OnChanged();
         }
         public Brush GetForeBrush(DevExpress.Utils.Drawing.GraphicsCache cache) => new SolidBrush(fore.IsEmpty ? SystemColors.ControlText : fore);
-        public Brush GetBackBrush(DevExpress.Utils.Drawing.GraphicsCache cache) => new SolidBrush(back.IsEmpty ? SystemColors.Control : back);
-        public StringFormat GetStringFormat() => new StringFormat();
         public void Reset() { back = back2 = fore = border = Color.Empty; font = null; image = null; OnChanged(); }
         internal void ApplyTo(System.Windows.Forms.Control c)
         {
-            if (Options.UseBackColor && !back.IsEmpty) c.BackColor = back;
+            if (Options.UseBackColor && !back.IsEmpty) try { c.BackColor = back; } catch (ArgumentException) { }
             if (Options.UseForeColor && !fore.IsEmpty) c.ForeColor = fore;
             if (Options.UseFont && font != null) c.Font = font;
         }
     }
 
     public class SerializableAppearanceObject : AppearanceObject { }
-    public class AppearanceObjectEx : AppearanceObject { }
+
+    public class StringFormatInfo
+    {
+        public StringFormatInfo(StringFormat format) { Value = format; }
+        public StringFormat Value { get; }
+    }
 
     public class FormatInfo
     {

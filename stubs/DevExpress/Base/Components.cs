@@ -1,5 +1,6 @@
-// Stand-in for DevExpress's WinForms library: image collections, tool tips, look-and-feel, skins, wait dialog and DX menus.
+// Stand-in for DevExpress's WinForms library: image collections, tool tips, the wait dialog, DX menus and the image resource cache.
 using System;
+using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
@@ -8,24 +9,41 @@ using System.Windows.Forms;
 namespace DevExpress.Utils
 {
     [Serializable]
-    public class ImageCollectionStreamer { public ImageList.ImageCollection Images => null; }
+    public class ImageCollectionStreamer { }
 
     public class ImageCollection : Component, ISupportInitialize
     {
         readonly ImageList list = new ImageList { ColorDepth = ColorDepth.Depth32Bit };
-        public ImageCollection() { }
+        public ImageCollection() { Images = new Images(list); }
         public ImageCollection(IContainer container) : this() { container?.Add(this); }
-        public ImageList.ImageCollection Images => list.Images;
+        public Images Images { get; }
         public ImageCollectionStreamer ImageStream { get; set; }
         public Size ImageSize { get => list.ImageSize; set => list.ImageSize = value; }
         public Color TransparentColor { get => list.TransparentColor; set => list.TransparentColor = value; }
-        public void AddImage(Image image) => list.Images.Add(image);
-        public void AddImage(Image image, string name) => list.Images.Add(name, image);
-        public void Clear() => list.Images.Clear();
-        public void InsertGalleryImage(string name, string path, Image image, int index) { if (image == null) image = new Bitmap(16, 16); list.Images.Add(name, image); }
+        public void InsertGalleryImage(string name, string path, Image image, int index) => Images.Add(image ?? new Bitmap(16, 16), name);
         public void BeginInit() { }
         public void EndInit() { }
         public static implicit operator ImageList(ImageCollection c) => c?.list;
+    }
+
+    // The images of an ImageCollection; naming a key past the end (as designer code does when its image stream is absent) adds a blank image.
+    public class Images : IEnumerable
+    {
+        readonly ImageList list;
+        internal Images(ImageList list) { this.list = list; }
+        public int Count => list.Images.Count;
+        public Image this[int index] { get => list.Images[index]; set => list.Images[index] = value; }
+        public Image this[string key] => list.Images[key];
+        public int Add(Image image) { list.Images.Add(image); return Count - 1; }
+        public int Add(Image image, string key) { list.Images.Add(key, image); return Count - 1; }
+        public void SetKeyName(int index, string key)
+        {
+            while (Count <= index) list.Images.Add(new Bitmap(list.ImageSize.Width, list.ImageSize.Height));
+            list.Images.SetKeyName(index, key);
+        }
+        public void Clear() => list.Images.Clear();
+        public IEnumerator GetEnumerator() => list.Images.GetEnumerator();
+        public static implicit operator ImageList.ImageCollection(Images images) => images?.list.Images;
     }
 
     public enum ToolTipIconSize { Small, Large }
@@ -34,20 +52,16 @@ namespace DevExpress.Utils
     public enum ToolTipAnchor { Default, Cursor, Object }
     public enum ToolTipLocation { Default, BottomLeft, BottomCenter, BottomRight, TopLeft, TopCenter, TopRight, LeftTop, LeftCenter, LeftBottom, RightTop, RightCenter, RightBottom }
 
-    public class ToolTipItem { public string Text { get; set; } public Image Image { get; set; } }
-    public class ToolTipTitleItem : ToolTipItem { }
-    public class ToolTipSeparatorItem : ToolTipItem { }
-    public class SuperToolTip
-    {
-        public List<ToolTipItem> Items { get; } = new List<ToolTipItem>();
-        public override string ToString() => string.Join(Environment.NewLine, Items.ConvertAll(i => i.Text));
-    }
+    [Serializable]
+    public class SuperToolTip { }
 
     public class ToolTipControlInfo
     {
         public ToolTipControlInfo() { }
         public ToolTipControlInfo(object obj, string text) { Object = obj; Text = text; }
         public ToolTipControlInfo(object obj, string text, string title) : this(obj, text) { Title = title; }
+        public ToolTipControlInfo(object obj, string text, string title, bool immediateToolTip, ToolTipIconType iconType, DefaultBoolean allowHtmlText) : this(obj, text, title) { IconType = iconType; AllowHtmlText = allowHtmlText; }
+        public DefaultBoolean AllowHtmlText { get; set; }
         public object Object { get; set; }
         public string Text { get; set; }
         public string Title { get; set; }
@@ -75,9 +89,7 @@ namespace DevExpress.Utils
         public static ToolTipController DefaultController { get; } = new ToolTipController();
         public int InitialDelay { get => tip.InitialDelay; set => tip.InitialDelay = value; }
         public int AutoPopDelay { get => tip.AutoPopDelay; set => tip.AutoPopDelay = value; }
-        public int ReshowDelay { get => tip.ReshowDelay; set => tip.ReshowDelay = value; }
         public bool Rounded { get; set; }
-        public bool ShowBeak { get; set; }
         public bool KeepWhileHovered { get; set; }
         public bool AllowHtmlText { get; set; }
         public DefaultBoolean CloseOnClick { get; set; }
@@ -86,21 +98,28 @@ namespace DevExpress.Utils
         public ToolTipType ToolTipType { get; set; }
         public ToolTipLocation ToolTipLocation { get; set; }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceTitle { get; } = new AppearanceObject();
         public event ToolTipControllerGetActiveObjectInfoEventHandler GetActiveObjectInfo;
-        public event EventHandler BeforeShow;
         public void SetToolTip(Control control, string text) => tip.SetToolTip(control, text);
         public void SetTitle(Control control, string title) { }
-        public void SetSuperTip(Control control, SuperToolTip superTip) => tip.SetToolTip(control, superTip?.ToString());
         public void SetAllowHtmlText(Control control, DefaultBoolean value) { }
-        public void SetToolTipIconType(Control control, ToolTipIconType type) { }
         public void ShowHint(string text) => ShowHint(text, Cursor.Position);
         public void ShowHint(string text, Point screenPoint) { var f = Form.ActiveForm; if (f != null) tip.Show(text, f, f.PointToClient(screenPoint), AutoPopDelay > 0 ? AutoPopDelay : 5000); }
         public void ShowHint(string text, string title, ToolTipLocation location, Point screenPoint) => ShowHint(text, screenPoint);
         public void ShowHint(ToolTipControlInfo info) => ShowHint(info?.Text);
         public void HideHint() { var f = Form.ActiveForm; if (f != null) tip.Hide(f); }
         internal void RaiseGetActiveObjectInfo(ToolTipControllerGetActiveObjectInfoEventArgs e) => GetActiveObjectInfo?.Invoke(this, e);
-        internal void RaiseBeforeShow() => BeforeShow?.Invoke(this, EventArgs.Empty);
+        // Lets a control that names this controller ask its GetActiveObjectInfo handlers for a hint when the mouse rests on it.
+        internal void Attach(Control c)
+        {
+            c.MouseHover += (s, e) =>
+            {
+                if (GetActiveObjectInfo == null) return;
+                var p = c.PointToClient(Cursor.Position);
+                var a = new ToolTipControllerGetActiveObjectInfoEventArgs(c, null, null, p);
+                GetActiveObjectInfo(this, a);
+                if (a.Info != null && !string.IsNullOrEmpty(a.Info.Text)) tip.Show(a.Info.Text, c, p.X, p.Y + 20, AutoPopDelay > 0 ? AutoPopDelay : 5000);
+            };
+        }
     }
 
     public class DefaultToolTipController : Component
@@ -111,8 +130,6 @@ namespace DevExpress.Utils
         public void SetAllowHtmlText(Control control, DefaultBoolean value) { }
         public void SetToolTip(Control control, string text) => DefaultController.SetToolTip(control, text);
         public void SetTitle(Control control, string title) { }
-        public void SetSuperTip(Control control, SuperToolTip superTip) => DefaultController.SetSuperTip(control, superTip);
-        public void SetToolTipIconType(Control control, ToolTipIconType type) { }
     }
 
     public class WaitDialogForm : Form
@@ -170,40 +187,20 @@ namespace DevExpress.Utils.Menu
         public event EventHandler Click;
         public void PerformClick() => Click?.Invoke(this, EventArgs.Empty);
     }
-    public class DXMenuCheckItem : DXMenuItem
+    public class DXPopupMenu : DXMenuItem
     {
-        public DXMenuCheckItem() { }
-        public DXMenuCheckItem(string caption) : base(caption) { }
-        public DXMenuCheckItem(string caption, bool check) : base(caption) { Checked = check; }
-        public bool Checked { get; set; }
-    }
-    public class DXMenuItemCollection : List<DXMenuItem> { }
-    public class DXSubMenuItem : DXMenuItem
-    {
-        public DXSubMenuItem() { }
-        public DXSubMenuItem(string caption) : base(caption) { }
-        public DXMenuItemCollection Items { get; } = new DXMenuItemCollection();
-        internal ToolStripMenuItem ToStrip()
-        {
-            var m = new ToolStripMenuItem(Caption, Image) { Enabled = Enabled, Visible = Visible };
-            foreach (var i in Items) m.DropDownItems.Add(i is DXSubMenuItem s ? s.ToStrip() : Strip(i));
-            return m;
-        }
-        internal static ToolStripMenuItem Strip(DXMenuItem i)
-        {
-            var t = new ToolStripMenuItem(i.Caption, i.Image) { Enabled = i.Enabled, Checked = i is DXMenuCheckItem c && c.Checked };
-            t.Click += (s, e) => i.PerformClick();
-            return t;
-        }
-    }
-    public class DXPopupMenu : DXSubMenuItem
-    {
-        public DXPopupMenu() { }
-        public DXPopupMenu(EventHandler beforePopup) { }
+        public List<DXMenuItem> Items { get; } = new List<DXMenuItem>();
         public void ShowPopup(Control control, Point pos)
         {
             var cms = new ContextMenuStrip();
-            foreach (var i in Items) if (i.Visible) cms.Items.Add(i is DXSubMenuItem s ? s.ToStrip() : Strip(i));
+            foreach (var i in Items)
+            {
+                if (!i.Visible) continue;
+                if (i.BeginGroup && cms.Items.Count > 0) cms.Items.Add(new ToolStripSeparator());
+                var it = i; var t = new ToolStripMenuItem(it.Caption, it.Image) { Enabled = it.Enabled };
+                t.Click += (s, e) => it.PerformClick();
+                cms.Items.Add(t);
+            }
             cms.Show(control, pos);
         }
     }

@@ -1,4 +1,4 @@
-// Stand-in for DevExpress's WinForms library: DevExpress.Compression.ZipArchive over System.IO.Compression.
+// Stand-in for DevExpress's WinForms library: DevExpress.Compression.ZipArchive over the framework's ZipFile.
 using System;
 using System.IO;
 using System.IO.Compression;

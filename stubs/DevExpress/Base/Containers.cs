@@ -1,4 +1,4 @@
-// Stand-in for DevExpress's WinForms library: tab control, layout items, wizard, list boxes, split container, error provider.
+// Stand-in for DevExpress's WinForms library: tab control, layout items, wizard, list boxes and the chart range client holder.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -17,17 +17,9 @@ namespace DevExpress.Utils.Menu
 
 namespace DevExpress.XtraTab
 {
-    public enum TabHeaderLocation { Top, Bottom, Left, Right }
-    public enum TabButtonShowMode { Default, Always, Never, WhenNeeded }
-    public enum ClosePageButtonShowMode { Default, InActiveTabPageHeader, InAllTabPageHeaders, InAllTabPagesAndTabControlHeader, InTabControlHeader, InActiveTabPageHeaderAndOnMouseHover, InAllTabPagesAndOnMouseHover }
-    [Flags] public enum TabButtons { None = 0, Prev = 1, Next = 2, Close = 4, Default = 8 }
 
     public class PageAppearance
     {
-        public AppearanceObject Header { get; } = new AppearanceObject();
-        public AppearanceObject HeaderActive { get; } = new AppearanceObject();
-        public AppearanceObject HeaderHotTracked { get; } = new AppearanceObject();
-        public AppearanceObject HeaderDisabled { get; } = new AppearanceObject();
         public AppearanceObject PageClient { get; } = new AppearanceObject();
     }
 
@@ -38,15 +30,9 @@ namespace DevExpress.XtraTab
         public XtraTabPage(string text) : this() { Text = text; }
         public PageAppearance Appearance { get; } = new PageAppearance();
         public Image Image { get; set; }
-        public XtraTabPageImageOptions ImageOptions { get; } = new XtraTabPageImageOptions();
-        public bool PageEnabled { get => Enabled; set => Enabled = value; }
         public bool PageVisible { get => pageVisible; set { pageVisible = value; Owner?.SyncPages(); } }
-        public DefaultBoolean ShowCloseButton { get; set; }
-        public string Tooltip { get; set; } = "";
-        public XtraTabControl TabControl => Owner;
         internal XtraTabControl Owner;
     }
-    public class XtraTabPageImageOptions { public Image Image { get; set; } public int ImageIndex { get; set; } = -1; }
 
     public class XtraTabPageCollection : Collection<XtraTabPage>
     {
@@ -55,7 +41,6 @@ namespace DevExpress.XtraTab
         public void AddRange(XtraTabPage[] pages) { foreach (var p in pages) Add(p); }
         public XtraTabPage Add(string text) { var p = new XtraTabPage(text); Add(p); return p; }
         public XtraTabPage this[string name] { get { foreach (var p in this) if (p.Name == name) return p; return null; } }
-        public void Move(int newPosition, XtraTabPage page) { Remove(page); Insert(Math.Min(newPosition, Count), page); }
         protected override void InsertItem(int index, XtraTabPage item) { item.Owner = owner; base.InsertItem(index, item); owner.SyncPages(); }
         protected override void RemoveItem(int index) { var p = this[index]; base.RemoveItem(index); owner.SyncPages(); p.Owner = null; }
         protected override void ClearItems() { base.ClearItems(); owner.SyncPages(); }
@@ -76,38 +61,42 @@ namespace DevExpress.XtraTab
     }
     public delegate void TabPageChangingEventHandler(object sender, TabPageChangingEventArgs e);
 
-    public class XtraTabControl : TabControl
+    public interface IXtraTab { }
+
+    public class XtraTabControl : TabControl, IXtraTab, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         bool syncing; XtraTabPage current;
         DefaultBoolean showHeader = DefaultBoolean.Default;
         public XtraTabControl() { TabPages = new XtraTabPageCollection(this); }
         public new Padding Padding { get; set; }
         public new XtraTabPageCollection TabPages { get; }
-        public PageAppearance AppearancePage { get; } = new PageAppearance();
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
+        public new AppearanceObject Appearance { get; } = new AppearanceObject();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
-        public TabHeaderLocation HeaderLocation { get => (TabHeaderLocation)Alignment; set => Alignment = (TabAlignment)value; }
-        public TabButtonShowMode HeaderButtonsShowMode { get; set; }
-        public TabButtons HeaderButtons { get; set; }
-        public TabHeaderLocation HeaderButtonsLocation { get; set; }
-        public ClosePageButtonShowMode ClosePageButtonShowMode { get; set; }
         public DefaultBoolean HeaderAutoFill { get; set; }
         public new DefaultBoolean Multiline { get => base.Multiline ? DefaultBoolean.True : DefaultBoolean.Default; set => base.Multiline = value == DefaultBoolean.True; }
         public DefaultBoolean MultiLine { get => Multiline; set => Multiline = value; }
         public BorderStyles BorderStyle { get; set; }
-        public BorderStyles BorderStylePage { get; set; }
-        public object Images { get; set; }
         public DefaultBoolean ShowTabHeader
         {
             get => showHeader;
             set { showHeader = value; if (value == DefaultBoolean.False) { Appearance2 = TabAppearance.FlatButtons; ItemSize = new Size(0, 1); SizeMode = TabSizeMode.Fixed; } else { Appearance2 = TabAppearance.Normal; SizeMode = TabSizeMode.Normal; } }
         }
         TabAppearance Appearance2 { get => base.Appearance; set => base.Appearance = value; }
-        public DefaultBoolean ShowHeaderFocus { get; set; }
         public XtraTabPage SelectedTabPage
         {
-            get => current ?? base.SelectedTab as XtraTabPage;
-            set { if (value != null && value.PageVisible && base.TabPages.Contains(value)) base.SelectedTab = value; }
+            get => current != null && TabPages.Contains(current) && current.PageVisible ? current : base.SelectedTab as XtraTabPage;
+            set
+            {
+                if (value == null || !value.PageVisible || !TabPages.Contains(value) || value == SelectedTabPage) return;
+                var c = new TabPageChangingEventArgs(SelectedTabPage, value);
+                SelectedPageChanging?.Invoke(this, c);
+                if (c.Cancel) return;
+                var prev = SelectedTabPage; current = value;
+                syncing = true; if (base.TabPages.Contains(value)) base.SelectedTab = value; syncing = false;
+                SelectedPageChanged?.Invoke(this, new TabPageChangedEventArgs(prev, value));
+            }
         }
         public int SelectedTabPageIndex { get => TabPages.IndexOf(SelectedTabPage); set { if (value >= 0 && value < TabPages.Count) SelectedTabPage = TabPages[value]; } }
         internal void SyncPages()
@@ -131,9 +120,9 @@ namespace DevExpress.XtraTab
                 }
             }
             ResumeLayout();
-            syncing = false;
             if (sel != null && base.TabPages.Contains(sel)) base.SelectedTab = sel;
-            var now = base.SelectedTab as XtraTabPage;
+            syncing = false;
+            var now = sel != null && base.TabPages.Contains(sel) ? sel : base.SelectedTab as XtraTabPage;
             if (now != current) { var prev = current; current = now; SelectedPageChanged?.Invoke(this, new TabPageChangedEventArgs(prev, now)); }
         }
         protected override void OnSelecting(TabControlCancelEventArgs e)
@@ -153,20 +142,42 @@ namespace DevExpress.XtraTab
             var prev = current; current = now;
             SelectedPageChanged?.Invoke(this, new TabPageChangedEventArgs(prev, now));
         }
+        protected override void OnControlAdded(ControlEventArgs e) { base.OnControlAdded(e); if (!syncing && e.Control is XtraTabPage p && !TabPages.Contains(p)) TabPages.Add(p); }
         public event TabPageChangedEventHandler SelectedPageChanged;
         public event TabPageChangingEventHandler SelectedPageChanging;
-        public event EventHandler CloseButtonClick;
-        public void MakePageVisible(XtraTabPage page) { }
     }
 }
 
 namespace DevExpress.XtraTab.ViewInfo
 {
-    public class ClosePageButtonEventArgs : EventArgs
+    public class BaseTabControlViewInfo
     {
-        public ClosePageButtonEventArgs(object prevPage, object page) { PrevPage = prevPage; Page = page; }
-        public object PrevPage { get; }
-        public object Page { get; }
+        public BaseTabControlViewInfo(IXtraTab tabControl) { TabControl = tabControl; }
+        public IXtraTab TabControl { get; }
+        protected virtual Rectangle CalcClientBounds(Graphics g, Rectangle bounds) => bounds;
+    }
+    public class SkinTabControlViewInfo : BaseTabControlViewInfo
+    {
+        public SkinTabControlViewInfo(IXtraTab tabControl) : base(tabControl) { }
+        protected DevExpress.Skins.SkinElement SkinPane { get; } = new DevExpress.Skins.SkinElement("TabPane");
+    }
+}
+
+namespace DevExpress.XtraTab.Registrator
+{
+    public class BaseViewInfoRegistrator
+    {
+        public virtual string ViewName => "Standard";
+        public virtual DevExpress.XtraTab.ViewInfo.BaseTabControlViewInfo CreateViewInfo(IXtraTab tabControl) => new DevExpress.XtraTab.ViewInfo.BaseTabControlViewInfo(tabControl);
+    }
+    public class SkinViewInfoRegistrator : BaseViewInfoRegistrator
+    {
+        public override string ViewName => "Skin";
+        public override DevExpress.XtraTab.ViewInfo.BaseTabControlViewInfo CreateViewInfo(IXtraTab tabControl) => new DevExpress.XtraTab.ViewInfo.SkinTabControlViewInfo(tabControl);
+    }
+    public class PaintStyleCollection : Collection<BaseViewInfoRegistrator>
+    {
+        public static PaintStyleCollection DefaultPaintStyles { get; } = new PaintStyleCollection();
     }
 }
 
@@ -183,21 +194,17 @@ namespace DevExpress.XtraLayout.Utils
         public int All { get => Left; set { Left = Right = Top = Bottom = value; } }
         public static readonly Padding Empty = new Padding(0);
     }
-    public enum LayoutVisibility { Always, Never, OnlyInCustomization, OnlyInRuntime }
 }
 
 namespace DevExpress.XtraLayout
 {
     public enum SizeConstraintsType { Default, SupportHorzAlignment, Custom }
-    public enum TextAlignModeItem { UseParentOptions, AutoSize, CustomSize }
 
     public class BaseLayoutItem : Component
     {
         public string Name { get; set; } = "";
         public string Text { get; set; } = "";
-        public string CustomizationFormText { get; set; } = "";
         public bool TextVisible { get; set; } = true;
-        public Size TextSize { get; set; }
         public int TextToControlDistance { get; set; }
         public Utils.Padding Padding { get; set; }
         public Utils.Padding Spacing { get; set; }
@@ -206,78 +213,39 @@ namespace DevExpress.XtraLayout
         public Size MinSize { get; set; }
         public Size MaxSize { get; set; }
         public SizeConstraintsType SizeConstraintsType { get; set; }
-        public Utils.LayoutVisibility Visibility { get; set; }
         public bool AllowHotTrack { get; set; }
-        public bool AllowHtmlStringInCaption { get; set; }
-        public AppearanceObject AppearanceItemCaption { get; } = new AppearanceObject();
-        public LayoutControlGroup Parent { get; set; }
         public object Tag { get; set; }
+        public virtual Rectangle Bounds => new Rectangle(Location, Size);
         public int Width { get => Size.Width; set => Size = new Size(value, Size.Height); }
         public int Height { get => Size.Height; set => Size = new Size(Size.Width, value); }
     }
     public class LayoutControlItem : BaseLayoutItem
     {
         public Control Control { get; set; }
-        public TextAlignModeItem TextAlignMode { get; set; }
-        public DevExpress.Utils.Locations TextLocation { get; set; }
-        public bool ContentVisible { get; set; } = true;
     }
+    public class LayoutControlGroup : BaseLayoutItem { public bool GroupBordersVisible { get; set; } = true; }
     public class LayoutRepositoryItem : LayoutControlItem
     {
         public LayoutRepositoryItem() { }
         public LayoutRepositoryItem(DevExpress.XtraEditors.Repository.RepositoryItem item) { RepositoryItem = item; }
         public DevExpress.XtraEditors.Repository.RepositoryItem RepositoryItem { get; set; }
         public object EditValue { get; set; }
+        public int EditorPreferredWidth { get; set; }
     }
-    public class EmptySpaceItem : BaseLayoutItem { }
-    public class SimpleSeparator : BaseLayoutItem { }
-    public class SplitterItem : BaseLayoutItem { }
-    public class LayoutGroupItemCollection : Collection<BaseLayoutItem> { public void AddRange(BaseLayoutItem[] items) { foreach (var i in items) Add(i); } }
-    public class LayoutControlGroup : BaseLayoutItem
-    {
-        public LayoutGroupItemCollection Items { get; } = new LayoutGroupItemCollection();
-        public bool GroupBordersVisible { get; set; } = true;
-        public DefaultBoolean EnableIndentsWithoutBorders { get; set; }
-        public AppearanceObject AppearanceGroup { get; } = new AppearanceObject();
-        public LayoutControlItem AddItem(string text, Control control) { var i = new LayoutControlItem { Text = text, Control = control, Parent = this }; Items.Add(i); return i; }
-        public LayoutControlItem AddItem() { var i = new LayoutControlItem { Parent = this }; Items.Add(i); return i; }
-        public void BeginUpdate() { }
-        public void EndUpdate() { }
-    }
-    public class TabbedControlGroup : BaseLayoutItem { public Collection<LayoutControlGroup> TabPages { get; } = new Collection<LayoutControlGroup>(); public int SelectedTabPageIndex { get; set; } }
 
-    public class LayoutControl : Panel, ISupportInitialize
-    {
-        public LayoutControl() { Root = new LayoutControlGroup { Name = "Root" }; }
-        public LayoutControlGroup Root { get; set; }
-        public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
-        public bool AllowCustomization { get; set; }
-        public void BeginInit() { }
-        public void EndInit() { }
-        public void BeginUpdate() => SuspendLayout();
-        public void EndUpdate() => ResumeLayout();
-        public LayoutControlItem GetItemByControl(Control c) { foreach (var i in Root.Items) if (i is LayoutControlItem li && li.Control == c) return li; return null; }
-    }
 }
 
 namespace DevExpress.XtraWizard
 {
     public enum Direction { Forward, Backward }
-    public enum WizardStyle { Wizard97, WizardAero }
 
     public class BaseWizardPage : Panel
     {
         public BaseWizardPage() { Dock = DockStyle.Fill; Visible = false; }
         [Browsable(true), EditorBrowsable(EditorBrowsableState.Always)]
         public override string Text { get => base.Text; set { base.Text = value; Owner?.UpdateHeader(); } }
-        public bool AllowNext { get; set; } = true;
-        public bool AllowBack { get; set; } = true;
-        public bool AllowCancel { get; set; } = true;
-        public bool AllowFinish { get; set; } = true;
         public WizardControl Owner { get; internal set; }
-        public event EventHandler PageInit;
         public event EventHandler PageCommit;
-        internal void RaiseInit() => PageInit?.Invoke(this, EventArgs.Empty);
         internal void RaiseCommit() => PageCommit?.Invoke(this, EventArgs.Empty);
     }
     public class WizardPage : BaseWizardPage
@@ -285,8 +253,7 @@ namespace DevExpress.XtraWizard
         string description = "";
         public string DescriptionText { get => description; set { description = value; Owner?.UpdateHeader(); } }
     }
-    public class WelcomeWizardPage : BaseWizardPage { public string IntroductionText { get; set; } = ""; public string ProceedText { get; set; } = ""; }
-    public class CompletionWizardPage : BaseWizardPage { public string FinishText { get; set; } = ""; public string ProceedText { get; set; } = ""; }
+    public class CompletionWizardPage : BaseWizardPage { }
 
     public class WizardPageChangingEventArgs : EventArgs
     {
@@ -297,14 +264,6 @@ namespace DevExpress.XtraWizard
         public bool Cancel { get; set; }
     }
     public delegate void WizardPageChangingEventHandler(object sender, WizardPageChangingEventArgs e);
-    public class WizardPageChangedEventArgs : EventArgs
-    {
-        public WizardPageChangedEventArgs(BaseWizardPage prevPage, BaseWizardPage page, Direction direction) { PrevPage = prevPage; Page = page; Direction = direction; }
-        public BaseWizardPage PrevPage { get; }
-        public BaseWizardPage Page { get; }
-        public Direction Direction { get; }
-    }
-    public delegate void WizardPageChangedEventHandler(object sender, WizardPageChangedEventArgs e);
     public class WizardButtonClickEventArgs : EventArgs
     {
         public WizardButtonClickEventArgs(BaseWizardPage page) { Page = page; }
@@ -312,14 +271,13 @@ namespace DevExpress.XtraWizard
         public bool Handled { get; set; }
     }
     public delegate void WizardButtonClickEventHandler(object sender, WizardButtonClickEventArgs e);
-    public class WizardCommandButtonClickEventArgs : WizardButtonClickEventArgs { public WizardCommandButtonClickEventArgs(BaseWizardPage page) : base(page) { } }
 
     public class WizardPageCollection : Collection<BaseWizardPage>
     {
         readonly WizardControl owner;
         internal WizardPageCollection(WizardControl owner) { this.owner = owner; }
         public void AddRange(BaseWizardPage[] pages) { foreach (var p in pages) Add(p); }
-        protected override void InsertItem(int index, BaseWizardPage item) { base.InsertItem(index, item); owner.Attach(item); }
+        protected override void InsertItem(int index, BaseWizardPage item) { if (Contains(item)) return; base.InsertItem(index, item); owner.Attach(item); }
     }
 
     public class WizardImageOptions { public Image Image { get; set; } }
@@ -343,21 +301,14 @@ namespace DevExpress.XtraWizard
             Dock = DockStyle.Fill;
             back.Click += (s, e) => SelectedPage = Step(-1) ?? selected;
             next.Click += (s, e) => { if (Pages.IndexOf(selected) == Pages.Count - 1) Finish(); else SelectedPage = Step(1) ?? selected; };
-            cancel.Click += (s, e) => { var c = new CancelEventArgs(); CancelClick?.Invoke(this, c); if (!c.Cancel) FindForm()?.Close(); };
+            cancel.Click += (s, e) => FindForm()?.Close();
             help.Click += (s, e) => HelpClick?.Invoke(this, new WizardButtonClickEventArgs(selected));
         }
         public WizardPageCollection Pages { get; }
         public WizardImageOptions ImageOptions { get; } = new WizardImageOptions();
         public WizardImageOptions HeaderImageOptions { get; } = new WizardImageOptions();
-        public Image Image { get => ImageOptions.Image; set => ImageOptions.Image = value; }
-        public Image HeaderImage { get => HeaderImageOptions.Image; set => HeaderImageOptions.Image = value; }
         public bool ShowHeaderImage { get; set; }
         public bool HelpVisible { get => help.Visible; set => help.Visible = value; }
-        public string NextText { get => next.Text; set => next.Text = value; }
-        public string PreviousText { get => back.Text; set => back.Text = value; }
-        public string CancelText { get => cancel.Text; set => cancel.Text = value; }
-        public string FinishText { get; set; } = "Finish";
-        public WizardStyle WizardStyle { get; set; }
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public BaseWizardPage SelectedPage
         {
@@ -372,37 +323,37 @@ namespace DevExpress.XtraWizard
                 if (prev != null) prev.Visible = false;
                 selected = e.Page; selected.Visible = true; selected.BringToFront();
                 UpdateHeader();
-                selected.RaiseInit();
-                SelectedPageChanged?.Invoke(this, new WizardPageChangedEventArgs(prev, selected, dir));
             }
         }
-        public int SelectedPageIndex { get => Pages.IndexOf(selected); set { if (value >= 0 && value < Pages.Count) SelectedPage = Pages[value]; } }
         BaseWizardPage Step(int d) { var i = Pages.IndexOf(selected) + d; return i >= 0 && i < Pages.Count ? Pages[i] : null; }
         void Finish()
         {
             selected?.RaiseCommit();
-            var c = new CancelEventArgs(); FinishClick?.Invoke(this, c);
-            if (!c.Cancel) FindForm()?.Close();
+            FindForm()?.Close();
         }
         internal void Attach(BaseWizardPage p)
         {
             p.Owner = this; p.Dock = DockStyle.Fill;
             if (p.Parent != body) { p.Parent?.Controls.Remove(p); body.Controls.Add(p); }
-            if (selected == null) { selected = p; p.Visible = true; UpdateHeader(); } else p.Visible = false;
+            if (selected == null && Pages.Contains(p)) { selected = p; UpdateHeader(); }
+            p.Visible = p == selected;
         }
         protected override void OnControlAdded(ControlEventArgs e)
         {
             base.OnControlAdded(e);
-            if (e.Control is BaseWizardPage p && !Pages.Contains(p)) Pages.Add(p); else if (e.Control is BaseWizardPage q) Attach(q);
+            if (e.Control is BaseWizardPage p) BeginInvokeAttach(p);
         }
+        void BeginInvokeAttach(BaseWizardPage p) { if (IsHandleCreated) BeginInvoke((Action)(() => Attach(p))); else pending.Add(p); }
+        readonly List<BaseWizardPage> pending = new List<BaseWizardPage>();
+        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); foreach (var p in pending) Attach(p); pending.Clear(); }
         internal void UpdateHeader()
         {
             title.Text = selected?.Text ?? "";
             desc.Text = (selected as WizardPage)?.DescriptionText ?? "";
             header.Visible = selected is WizardPage;
             var last = Pages.IndexOf(selected) == Pages.Count - 1;
-            back.Enabled = Pages.IndexOf(selected) > 0 && (selected?.AllowBack ?? true);
-            next.Text = last ? FinishText : "Next >";
+            back.Enabled = Pages.IndexOf(selected) > 0;
+            next.Text = last ? "Finish" : "Next >";
         }
         void LayoutButtons()
         {
@@ -412,18 +363,16 @@ namespace DevExpress.XtraWizard
         public void BeginInit() { }
         public void EndInit() { }
         public event WizardPageChangingEventHandler SelectedPageChanging;
-        public event WizardPageChangedEventHandler SelectedPageChanged;
         public event WizardButtonClickEventHandler HelpClick;
-        public event CancelEventHandler CancelClick;
-        public event CancelEventHandler FinishClick;
     }
-    public delegate void WizardCommandButtonClickEventHandler(object sender, WizardCommandButtonClickEventArgs e);
 }
 
 namespace DevExpress.XtraEditors
 {
-    public class ListBoxControl : ListBox
+    public class ListBoxControl : ListBox, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         public ListBoxControl() { IntegralHeight = false; Look.Bind(this, Appearance); }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
@@ -456,11 +405,12 @@ namespace DevExpress.XtraEditors
     {
         public object ImageList { get; set; }
         public string ImageIndexMember { get; set; } = "";
-        public string ImageMember { get; set; } = "";
     }
 
-    public class CheckedListBoxControl : CheckedListBox
+    public class CheckedListBoxControl : CheckedListBox, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         object dataSource; string displayMember = "", valueMember = "";
         bool syncing;
         public CheckedListBoxControl()
@@ -468,19 +418,19 @@ namespace DevExpress.XtraEditors
             IntegralHeight = false; CheckOnClick = true; Look.Bind(this, Appearance);
             Items = new CheckedListBoxItemCollection();
             Items.Changed += (s, e) => Sync();
-            Items.ItemStateChanged = i => { if (!syncing && !IsDisposed && i >= 0 && i < base.Items.Count) { syncing = true; base.SetItemCheckState(i, Items[i].CheckState); syncing = false; } };
+            Items.ItemStateChanged = i => { if (!syncing && IsHandleCreated && !IsDisposed && i >= 0 && i < base.Items.Count) { syncing = true; base.SetItemCheckState(i, Items[i].CheckState); syncing = false; } };
         }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public new BorderStyles BorderStyle { get; set; }
+        public new SelectionMode SelectionMode { get; set; } = SelectionMode.One;
         public new CheckedListBoxItemCollection Items { get; }
         public new object DataSource { get => dataSource; set { dataSource = value; Load(); } }
         public new string DisplayMember { get => displayMember; set { displayMember = value ?? ""; Load(); } }
         public new string ValueMember { get => valueMember; set { valueMember = value ?? ""; Load(); } }
-        public string CheckMember { get; set; } = "";
         public int ItemCount => Items.Count;
+        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); Sync(); }
         public new List<object> CheckedItems { get { var l = new List<object>(); foreach (var i in Items) if (i.CheckState == CheckState.Checked) l.Add(i.Value); return l; } }
-        public new List<int> CheckedIndices { get { var l = new List<int>(); for (int i = 0; i < Items.Count; i++) if (Items[i].CheckState == CheckState.Checked) l.Add(i); return l; } }
         public new object SelectedValue => SelectedIndex < 0 ? null : Items[SelectedIndex].Value;
         public new object SelectedItem => SelectedIndex < 0 ? null : Items[SelectedIndex];
         void Load()
@@ -499,9 +449,6 @@ namespace DevExpress.XtraEditors
             syncing = false;
         }
         public object GetItem(int index) => index >= 0 && index < Items.Count ? Items[index] : null;
-        public object GetItemValue(int index) => index >= 0 && index < Items.Count ? Items[index].Value : null;
-        public new bool GetItemChecked(int index) => Items[index].CheckState == CheckState.Checked;
-        public new CheckState GetItemCheckState(int index) => Items[index].CheckState;
         public new void SetItemChecked(int index, bool value) => SetItemCheckState(index, value ? CheckState.Checked : CheckState.Unchecked);
         public new void SetItemCheckState(int index, CheckState value) => Items[index].CheckState = value;
         public void CheckAll() { for (int i = 0; i < Items.Count; i++) SetItemChecked(i, true); }
@@ -519,54 +466,14 @@ namespace DevExpress.XtraEditors
         public new event DevExpress.XtraEditors.Controls.ItemCheckEventHandler ItemCheck;
     }
 
-    public enum SplitFixedPanel { None, Panel1, Panel2 }
-    public enum SplitPanelVisibility { Both, Panel1, Panel2 }
-    public class SplitGroupPanel : PanelControl
-    {
-        [Browsable(true), EditorBrowsable(EditorBrowsableState.Always)]
-        public override string Text { get; set; }
-        public bool ShowCaption { get; set; }
-    }
-    public class SplitContainerControl : PanelControl, ISupportInitialize
-    {
-        readonly SplitContainer split = new SplitContainer { Dock = DockStyle.Fill };
-        public SplitContainerControl()
-        {
-            Panel1 = new SplitGroupPanel { Dock = DockStyle.Fill, BorderStyle = BorderStyles.NoBorder };
-            Panel2 = new SplitGroupPanel { Dock = DockStyle.Fill, BorderStyle = BorderStyles.NoBorder };
-            split.Panel1.Controls.Add(Panel1); split.Panel2.Controls.Add(Panel2);
-            split.SplitterMoved += (s, e) => SplitterPositionChanged?.Invoke(this, EventArgs.Empty);
-            Controls.Add(split);
-        }
-        public SplitGroupPanel Panel1 { get; }
-        public SplitGroupPanel Panel2 { get; }
-        public bool Horizontal { get => split.Orientation == Orientation.Vertical; set => split.Orientation = value ? Orientation.Vertical : Orientation.Horizontal; }
-        public int SplitterPosition { get => split.SplitterDistance; set { try { split.SplitterDistance = value; } catch (ArgumentException) { } } }
-        public SplitFixedPanel FixedPanel { get => (SplitFixedPanel)split.FixedPanel; set => split.FixedPanel = (FixedPanel)value; }
-        public SplitPanelVisibility PanelVisibility { get => split.Panel1Collapsed ? SplitPanelVisibility.Panel2 : split.Panel2Collapsed ? SplitPanelVisibility.Panel1 : SplitPanelVisibility.Both; set { split.Panel1Collapsed = value == SplitPanelVisibility.Panel2; split.Panel2Collapsed = value == SplitPanelVisibility.Panel1; } }
-        public SplitFixedPanel CollapsePanel { get; set; }
-        public bool Collapsed { get => CollapsePanel == SplitFixedPanel.Panel1 ? split.Panel1Collapsed : split.Panel2Collapsed; set { if (CollapsePanel == SplitFixedPanel.Panel1) split.Panel1Collapsed = value; else if (CollapsePanel == SplitFixedPanel.Panel2) split.Panel2Collapsed = value; } }
-        public bool IsSplitterFixed { get => split.IsSplitterFixed; set => split.IsSplitterFixed = value; }
-        public void BeginInit() { }
-        public void EndInit() { }
-        public event EventHandler SplitterPositionChanged;
-    }
 }
 
-namespace DevExpress.XtraEditors.DXErrorProvider
+
+namespace DevExpress.XtraEditors
 {
-    public enum ErrorType { None, Default, Information, Warning, Critical, User1, User2 }
-    public class DXErrorProvider : Component
+    public class DateTimeChartRangeControlClient : Component, ISupportInitialize
     {
-        readonly ErrorProvider provider = new ErrorProvider { BlinkStyle = ErrorBlinkStyle.NeverBlink };
-        public DXErrorProvider() { }
-        public DXErrorProvider(IContainer container) : this() { container?.Add(this); }
-        public ContainerControl ContainerControl { get => provider.ContainerControl; set => provider.ContainerControl = value; }
-        public bool HasErrors { get; private set; }
-        public void SetError(Control control, string text) { provider.SetError(control, text); HasErrors |= !string.IsNullOrEmpty(text); }
-        public void SetError(Control control, string text, ErrorType type) => SetError(control, text);
-        public string GetError(Control control) => provider.GetError(control);
-        public void SetIconAlignment(Control control, ErrorIconAlignment value) => provider.SetIconAlignment(control, value);
-        public void ClearErrors() { provider.Clear(); HasErrors = false; }
+        public void BeginInit() { }
+        public void EndInit() { }
     }
 }

@@ -18,6 +18,7 @@ namespace DevExpress.XtraEditors
     internal static class Look
     {
         public static void Bind(Control c, AppearanceObject a) => a.Changed += (s, e) => a.ApplyTo(c);
+        public static void Tip(Control c, string text) { ToolTipController.DefaultController.SetToolTip(c, text); foreach (Control child in c.Controls) Tip(child, text); }
         public static ButtonBorderStyle Border(BorderStyles b) => b == BorderStyles.NoBorder ? ButtonBorderStyle.None : b == BorderStyles.Style3D ? ButtonBorderStyle.Inset : ButtonBorderStyle.Solid;
     }
 
@@ -26,11 +27,6 @@ namespace DevExpress.XtraEditors
         public XtraForm() { Look.Bind(this, Appearance); }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
-        public bool AllowFormSkin { get; set; } = true;
-        public DefaultBoolean ShowMdiChildCaptionInParentTitle { get; set; }
-        public FormBorderEffect FormBorderEffect { get; set; }
-        public FormIconOptions IconOptions { get; } = new FormIconOptions();
-        public string HtmlText { get => Text; set => Text = value; }
         public ScaleDPIInfo ScaleDPI => new ScaleDPIInfo(this);
     }
     public class ScaleDPIInfo
@@ -38,10 +34,7 @@ namespace DevExpress.XtraEditors
         readonly Control owner;
         public ScaleDPIInfo(Control owner) { this.owner = owner; }
         public float ScaleFactorHorz { get { using (var g = owner.CreateGraphics()) return g.DpiX / 96f; } }
-        public float ScaleFactorVert { get { using (var g = owner.CreateGraphics()) return g.DpiY / 96f; } }
     }
-    public enum FormBorderEffect { Default, None, Shadow, Glow }
-    public class FormIconOptions { public Icon Icon { get; set; } public Image Image { get; set; } public bool ShowIcon { get; set; } = true; }
 
     public class XtraUserControl : UserControl
     {
@@ -50,7 +43,7 @@ namespace DevExpress.XtraEditors
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
     }
 
-    public class PanelControl : Panel
+    public class PanelControl : Panel, ISupportInitialize
     {
         BorderStyles border = BorderStyles.Default;
         public PanelControl() { Look.Bind(this, Appearance); SetStyle(ControlStyles.ResizeRedraw | ControlStyles.OptimizedDoubleBuffer, true); }
@@ -58,10 +51,12 @@ namespace DevExpress.XtraEditors
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public new BorderStyles BorderStyle { get => border; set { border = value; Invalidate(); } }
         public bool AllowHtmlText { get; set; }
-        public bool AllowTouchScroll { get; set; }
         public Image ContentImage { get; set; }
         public ContentAlignment ContentImageAlignment { get; set; } = ContentAlignment.MiddleCenter;
-        public ToolTipController ToolTipController { get; set; }
+        ToolTipController toolTipController;
+        public ToolTipController ToolTipController { get => toolTipController; set { toolTipController = value; value?.Attach(this); } }
+        public void BeginInit() { }
+        public void EndInit() { }
         protected override void OnPaint(PaintEventArgs e)
         {
             base.OnPaint(e);
@@ -86,9 +81,6 @@ namespace DevExpress.XtraEditors
         public GroupControl() { Padding = new Padding(2, CaptionHeight, 2, 2); AppearanceCaption.Changed += (s, e) => Invalidate(); }
         public AppearanceObject AppearanceCaption { get; } = new AppearanceObject();
         public bool ShowCaption { get => showCaption; set { showCaption = value; Padding = new Padding(2, value ? CaptionHeight : 2, 2, 2); Invalidate(); } }
-        public Locations CaptionLocation { get; set; }
-        public Image CaptionImage { get; set; }
-        public GroupControlImageOptions CaptionImageOptions { get; } = new GroupControlImageOptions();
         [Browsable(true), EditorBrowsable(EditorBrowsableState.Always)]
         public override string Text { get => base.Text; set { base.Text = value; Invalidate(); } }
         protected override void OnPaint(PaintEventArgs e)
@@ -97,15 +89,12 @@ namespace DevExpress.XtraEditors
             if (!showCaption) return;
             var r = new Rectangle(0, 0, Width, CaptionHeight);
             using (var b = new SolidBrush(AppearanceCaption.Options.UseBackColor ? AppearanceCaption.BackColor : SystemColors.ControlLight)) e.Graphics.FillRectangle(b, r);
-            var img = CaptionImage ?? CaptionImageOptions.Image;
             int x = 4;
-            if (img != null) { e.Graphics.DrawImage(img, x, (CaptionHeight - img.Height) / 2); x += img.Width + 4; }
             TextRenderer.DrawText(e.Graphics, Text, AppearanceCaption.Options.UseFont ? AppearanceCaption.Font : Font, new Rectangle(x, 0, Width - x, CaptionHeight),
                 AppearanceCaption.Options.UseForeColor ? AppearanceCaption.ForeColor : ForeColor, TextFormatFlags.VerticalCenter | TextFormatFlags.Left | TextFormatFlags.EndEllipsis);
             ControlPaint.DrawBorder(e.Graphics, ClientRectangle, SystemColors.ControlDark, ButtonBorderStyle.Solid);
         }
     }
-    public class GroupControlImageOptions { public Image Image { get; set; } public int ImageIndex { get; set; } = -1; public object Images { get; set; } }
 
     public class PopupContainerControl : PanelControl
     {
@@ -117,8 +106,6 @@ namespace DevExpress.XtraEditors
         public XtraScrollableControl() { AutoScroll = true; Look.Bind(this, Appearance); }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
-        public bool AlwaysScrollActiveControlIntoView { get; set; } = true;
-        public bool FireScrollEventOnMouseWheel { get; set; }
     }
 
     public class LabelControl : Label
@@ -127,8 +114,6 @@ namespace DevExpress.XtraEditors
         BorderStyles border = BorderStyles.Default;
         public LabelControl() { Look.Bind(this, Appearance); Appearance.Changed += (s, e) => ApplyTextOptions(); AutoSize = true; }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceHovered { get; } = new AppearanceObject();
-        public AppearanceObject AppearancePressed { get; } = new AppearanceObject();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public LabelControlImageOptions ImageOptions { get; } = new LabelControlImageOptions();
         public bool AllowHtmlString { get; set; }
@@ -136,10 +121,11 @@ namespace DevExpress.XtraEditors
         public bool LineVisible { get; set; }
         public LabelLineOrientation LineOrientation { get; set; }
         public ImageAlignToText ImageAlignToText { get; set; }
-        public string ToolTip { get; set; } = "";
-        public ToolTipController ToolTipController { get; set; }
+        string toolTip = "";
+        public string ToolTip { get => toolTip; set { toolTip = value ?? ""; Look.Tip(this, toolTip); } }
+        ToolTipController toolTipController;
+        public ToolTipController ToolTipController { get => toolTipController; set { toolTipController = value; value?.Attach(this); } }
         public SuperToolTip SuperTip { get; set; }
-        public bool ShowLineShadow { get; set; }
         public new BorderStyles BorderStyle { get => border; set { border = value; base.BorderStyle = value == BorderStyles.NoBorder || value == BorderStyles.Default ? System.Windows.Forms.BorderStyle.None : System.Windows.Forms.BorderStyle.FixedSingle; } }
         public LabelAutoSizeMode AutoSizeMode
         {
@@ -161,7 +147,9 @@ namespace DevExpress.XtraEditors
         protected override void OnPaint(PaintEventArgs e)
         {
             if (LineVisible && string.IsNullOrEmpty(Text)) { var y = Height / 2; e.Graphics.DrawLine(SystemPens.ControlDark, 0, y, Width, y); return; }
-            base.OnPaint(e);
+            if (!AllowHtmlString || Text == null || Text.IndexOf('<') < 0) { base.OnPaint(e); return; }
+            var plain = System.Text.RegularExpressions.Regex.Replace(Text, "<[^>]*>", "");
+            TextRenderer.DrawText(e.Graphics, plain, Font, ClientRectangle, ForeColor, TextFormatFlags.WordBreak | (AutoEllipsis ? TextFormatFlags.EndEllipsis : 0));
         }
     }
     public class LabelControlImageOptions { public Image Image { get; set; } public int ImageIndex { get; set; } = -1; public object Images { get; set; } public ContentAlignment Alignment { get; set; } }
@@ -169,13 +157,8 @@ namespace DevExpress.XtraEditors
     public class HyperlinkLabelControl : LabelControl
     {
         public HyperlinkLabelControl() { Cursor = Cursors.Hand; ForeColor = Color.Blue; }
-        public AppearanceObject LinkAppearance { get; } = new AppearanceObject();
         public LinkBehavior LinkBehavior { get; set; }
-        public event HyperlinkClickEventHandler HyperlinkClick;
-        protected override void OnClick(EventArgs e) { base.OnClick(e); HyperlinkClick?.Invoke(this, new HyperlinkClickEventArgs { Text = Text, Link = Text }); }
     }
-    public class HyperlinkClickEventArgs : EventArgs { public string Text { get; set; } public string Link { get; set; } public MouseEventArgs MouseArgs { get; set; } }
-    public delegate void HyperlinkClickEventHandler(object sender, HyperlinkClickEventArgs e);
 
     public class SimpleButtonImageOptions
     {
@@ -186,10 +169,7 @@ namespace DevExpress.XtraEditors
         public object ImageList { get => list; set { list = value; Changed?.Invoke(); } }
         public object Images { get => list; set => ImageList = value; }
         public ImageLocation Location { get => location; set { location = value; Changed?.Invoke(); } }
-        public int ImageToTextIndent { get; set; } = 4;
         public ImageAlignToText ImageToTextAlignment { get; set; }
-        public Image SvgImage { get; set; }
-        public Size SvgImageSize { get; set; }
     }
 
     public class SimpleButton : Button
@@ -200,8 +180,6 @@ namespace DevExpress.XtraEditors
             ImageOptions.Changed = ApplyImage;
         }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceHovered { get; } = new AppearanceObject();
-        public AppearanceObject AppearancePressed { get; } = new AppearanceObject();
         public AppearanceObject AppearanceDisabled { get; } = new AppearanceObject();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public SimpleButtonImageOptions ImageOptions { get; } = new SimpleButtonImageOptions();
@@ -213,16 +191,15 @@ namespace DevExpress.XtraEditors
         public PaintStyles PaintStyle { get; set; }
         public bool AllowFocus { get => TabStop; set { TabStop = value; SetStyle(ControlStyles.Selectable, value); } }
         public DefaultBoolean AllowHtmlDraw { get; set; }
-        public bool AllowGlyphSkinning { get; set; }
-        public DefaultBoolean ShowFocusRectangle { get; set; }
-        public string ToolTip { get; set; } = "";
-        public string ToolTipTitle { get; set; } = "";
-        public ToolTipController ToolTipController { get; set; }
+        string toolTip = "";
+        public string ToolTip { get => toolTip; set { toolTip = value ?? ""; Look.Tip(this, toolTip); } }
+        ToolTipController toolTipController;
+        public ToolTipController ToolTipController { get => toolTipController; set { toolTipController = value; value?.Attach(this); } }
         public SuperToolTip SuperTip { get; set; }
-        public bool AutoWidthInLayoutControl { get; set; }
         DevExpress.XtraEditors.ViewInfo.BaseButtonViewInfo viewInfo;
         public DevExpress.XtraEditors.ViewInfo.BaseButtonViewInfo GetButtonViewInfo() => viewInfo ?? (viewInfo = new DevExpress.XtraEditors.ViewInfo.BaseButtonViewInfo(this));
         public DevExpress.Utils.Menu.IDXMenuManager MenuManager { get; set; }
+        protected override void OnHandleCreated(EventArgs e) { ApplyImage(); base.OnHandleCreated(e); }
         void ApplyImage()
         {
             var img = ImageOptions.Image;
@@ -244,31 +221,29 @@ namespace DevExpress.XtraEditors
         public object DropDownControl { get; set; }
         public DropDownArrowStyle DropDownArrowStyle { get; set; }
         public bool ActAsDropDown { get; set; }
-        public bool IsOpened { get; private set; }
-        public event EventHandler ArrowButtonClick;
         public void ShowDropDown()
         {
             if (DropDownControl is ContextMenuStrip cms) cms.Show(this, new Point(0, Height));
             else if (DropDownControl is DevExpress.Utils.Menu.DXPopupMenu dx) dx.ShowPopup(this, new Point(0, Height));
             else DropDownControl?.GetType().GetMethod("ShowPopup", new[] { typeof(Point) })?.Invoke(DropDownControl, new object[] { PointToScreen(new Point(0, Height)) });
         }
-        public void HideDropDown() { if (DropDownControl is ContextMenuStrip cms) cms.Close(); }
         protected override void OnClick(EventArgs e)
         {
-            if (ActAsDropDown || DropDownArrowStyle == DropDownArrowStyle.Show) { ArrowButtonClick?.Invoke(this, e); ShowDropDown(); }
+            if (ActAsDropDown || DropDownArrowStyle == DropDownArrowStyle.Show) ShowDropDown();
             base.OnClick(e);
         }
         protected override void OnPaint(PaintEventArgs pe)
         {
             base.OnPaint(pe);
-            if (DropDownArrowStyle != DropDownArrowStyle.Hide) TextRenderer.DrawText(pe.Graphics, "▾", Font, new Rectangle(Width - 16, 0, 14, Height), ForeColor, TextFormatFlags.VerticalCenter | TextFormatFlags.HorizontalCenter);
+            if (DropDownArrowStyle == DropDownArrowStyle.Hide || DropDownControl == null) return;
+            int x = Width - 10, y = Height / 2;
+            pe.Graphics.FillPolygon(SystemBrushes.ControlText, new[] { new Point(x - 4, y - 2), new Point(x + 4, y - 2), new Point(x, y + 2) });
         }
     }
 
     public class XtraMessageBox
     {
         public static bool AllowHtmlText { get; set; }
-        public static DefaultBoolean SmartTextWrap { get; set; }
         public static DialogResult Show(string text) => MessageBox.Show(text);
         public static DialogResult Show(string text, string caption) => MessageBox.Show(text, caption);
         public static DialogResult Show(string text, string caption, MessageBoxButtons buttons) => MessageBox.Show(text, caption, buttons);
@@ -284,21 +259,12 @@ namespace DevExpress.XtraEditors
         public static DialogResult Show(IWin32Window owner, string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon, DefaultBoolean allowHtmlText) => MessageBox.Show(owner, text, caption, buttons, icon);
         public static DialogResult Show(UserLookAndFeel lookAndFeel, string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon) => MessageBox.Show(text, caption, buttons, icon);
         public static DialogResult Show(UserLookAndFeel lookAndFeel, IWin32Window owner, string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon) => MessageBox.Show(owner, text, caption, buttons, icon);
-        public static DialogResult Show(XtraMessageBoxArgs args) => MessageBox.Show(args.Owner, args.Text, args.Caption);
-    }
-    public class XtraMessageBoxArgs
-    {
-        public IWin32Window Owner { get; set; }
-        public string Text { get; set; } = "";
-        public string Caption { get; set; } = "";
-        public DialogResult[] Buttons { get; set; }
     }
 
     public class SplitterControl : Splitter
     {
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public DefaultBoolean ShowSplitGlyph { get; set; }
     }
 
     public static class WindowsFormsSettings
@@ -306,11 +272,5 @@ namespace DevExpress.XtraEditors
         public static bool AllowDpiScale { get; set; }
         public static void SetDPIAware() { }
         public static void SetPerMonitorDpiAware() { }
-        public static void EnableFormSkins() { }
-        public static void EnableMdiFormSkins() { }
-        public static void ForceDirectXPaint() { }
-        public static DefaultBoolean AllowDefaultSvgImages { get; set; }
-        public static UserLookAndFeel DefaultLookAndFeel => UserLookAndFeel.Default;
-        public static Font DefaultFont { get; set; } = Control.DefaultFont;
     }
 }

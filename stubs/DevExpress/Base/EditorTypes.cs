@@ -18,27 +18,22 @@ namespace DevExpress.Data
 namespace DevExpress.XtraEditors.Mask
 {
     public enum MaskType { None, DateTime, DateTimeAdvancingCaret, Numeric, RegEx, Regular, Simple, Custom, TimeSpan }
-    public enum AutoCompleteType { Default, None, Strong, Optimistic }
     public class MaskProperties
     {
         public MaskType MaskType { get; set; }
         public string EditMask { get; set; } = "";
         public bool UseMaskAsDisplayFormat { get; set; }
-        public bool IgnoreMaskBlank { get; set; } = true;
         public bool ShowPlaceHolders { get; set; } = true;
         public bool SaveLiteral { get; set; } = true;
         public bool BeepOnError { get; set; }
         public char PlaceHolder { get; set; } = '_';
-        public AutoCompleteType AutoComplete { get; set; }
         public System.Globalization.CultureInfo Culture { get; set; }
     }
     public class MaskSettings
     {
         readonly Dictionary<string, object> values = new Dictionary<string, object>();
-        public string MaskExpression { get; set; }
         public void Set(string name, object value) => values[name] = value;
         public object Get(string name) => values.TryGetValue(name, out var v) ? v : null;
-        public void Configure<T>() { }
     }
 }
 
@@ -58,7 +53,6 @@ namespace DevExpress.XtraEditors.Controls
     public enum PaintStyles { Default, Light, Standard }
     public enum CameraMenuItemVisibility { Auto, Always, Never }
     public enum PopupCloseMode { Normal, Cancel, Immediate, ButtonClick, CloseUpKey }
-    public enum ShowButtonModeEnum { Default, ShowAlways, ShowForFocusedCell, ShowForFocusedRow, ShowOnlyInEditor }
 
     public class EditorButtonImageOptions
     {
@@ -66,14 +60,12 @@ namespace DevExpress.XtraEditors.Controls
         public int ImageIndex { get; set; } = -1;
         public object Images { get; set; }
         public DevExpress.XtraEditors.ImageLocation Location { get; set; }
-        public Image SvgImage { get; set; }
-        public Size SvgImageSize { get; set; }
         public bool EnableTransparency { get; set; }
     }
 
     public class EditorButton
     {
-        public EditorButton() { }
+        public EditorButton() : this(ButtonPredefines.Ellipsis) { }
         public EditorButton(ButtonPredefines kind) { Kind = kind; }
         public EditorButton(ButtonPredefines kind, string toolTip) : this(kind) { ToolTip = toolTip; }
         public EditorButton(ButtonPredefines kind, Image image, string toolTip) : this(kind, toolTip) { Image = image; }
@@ -85,54 +77,36 @@ namespace DevExpress.XtraEditors.Controls
             if (imageOptions != null) ImageOptions = imageOptions;
             Shortcut = shortcut; ToolTip = toolTip; Tag = tag; SuperTip = superTip; ToolTipAnchor = toolTipAnchor;
         }
-        public ButtonPredefines Kind { get; set; }
+        ButtonPredefines kind; int width = -1; bool enabled = true, visible = true; string toolTip = "";
+        public ButtonPredefines Kind { get => kind; set { kind = value; Collection?.Refresh(); } }
         public string Caption { get; set; } = "";
-        public int Width { get; set; } = -1;
-        public bool Enabled { get; set; } = true;
-        public bool Visible { get; set; } = true;
+        public int Width { get => width; set { width = value; Collection?.Refresh(); } }
+        public bool Enabled { get => enabled; set { enabled = value; Collection?.Refresh(); } }
+        public bool Visible { get => visible; set { visible = value; Collection?.Refresh(); } }
         public bool IsLeft { get; set; }
-        public bool IsDefaultButton { get; set; }
         public EditorButtonImageOptions ImageOptions { get; private set; } = new EditorButtonImageOptions();
         public Image Image { get => ImageOptions.Image; set => ImageOptions.Image = value; }
         public KeyShortcut Shortcut { get; set; }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public string ToolTip { get; set; } = "";
+        public string ToolTip { get => toolTip; set { toolTip = value ?? ""; Collection?.Refresh(); } }
         public object Tag { get; set; }
         public SuperToolTip SuperTip { get; set; }
         public ToolTipAnchor ToolTipAnchor { get; set; }
         public int Index => Collection == null ? -1 : Collection.IndexOf(this);
         internal EditorButtonCollection Collection;
-        internal string Glyph()
-        {
-            switch (Kind)
-            {
-                case ButtonPredefines.Combo: case ButtonPredefines.DropDown: case ButtonPredefines.Down: case ButtonPredefines.SpinDown: return "▾";
-                case ButtonPredefines.Up: case ButtonPredefines.SpinUp: return "▴";
-                case ButtonPredefines.Ellipsis: return "…";
-                case ButtonPredefines.Clear: case ButtonPredefines.Delete: case ButtonPredefines.Close: return "×";
-                case ButtonPredefines.Plus: return "+";
-                case ButtonPredefines.Minus: return "-";
-                case ButtonPredefines.OK: return "✓";
-                case ButtonPredefines.Search: return "?";
-                case ButtonPredefines.Left: case ButtonPredefines.SpinLeft: return "◂";
-                case ButtonPredefines.Right: case ButtonPredefines.SpinRight: return "▸";
-                case ButtonPredefines.Redo: return "↻";
-                case ButtonPredefines.Undo: return "↺";
-                default: return Caption ?? "";
-            }
-        }
     }
 
     public class EditorButtonCollection : Collection<EditorButton>
     {
         internal event EventHandler Changed;
+        internal bool Touched;
+        internal void Refresh() => Changed?.Invoke(this, EventArgs.Empty);
         public void AddRange(EditorButton[] buttons) { foreach (var b in buttons) Add(b); }
         public EditorButton Add(ButtonPredefines kind) { var b = new EditorButton(kind); Add(b); return b; }
-        protected override void InsertItem(int index, EditorButton item) { item.Collection = this; base.InsertItem(index, item); Changed?.Invoke(this, EventArgs.Empty); }
-        protected override void RemoveItem(int index) { base.RemoveItem(index); Changed?.Invoke(this, EventArgs.Empty); }
-        protected override void ClearItems() { base.ClearItems(); Changed?.Invoke(this, EventArgs.Empty); }
-        protected override void SetItem(int index, EditorButton item) { item.Collection = this; base.SetItem(index, item); Changed?.Invoke(this, EventArgs.Empty); }
-        public int VisibleCount { get { int n = 0; foreach (var b in this) if (b.Visible) n++; return n; } }
+        protected override void InsertItem(int index, EditorButton item) { Touched = true; item.Collection = this; base.InsertItem(index, item); Changed?.Invoke(this, EventArgs.Empty); }
+        protected override void RemoveItem(int index) { Touched = true; base.RemoveItem(index); Changed?.Invoke(this, EventArgs.Empty); }
+        protected override void ClearItems() { Touched = true; base.ClearItems(); Changed?.Invoke(this, EventArgs.Empty); }
+        protected override void SetItem(int index, EditorButton item) { Touched = true; item.Collection = this; base.SetItem(index, item); Changed?.Invoke(this, EventArgs.Empty); }
         public void Assign(EditorButtonCollection source) { Clear(); foreach (var b in source) Add(b); }
     }
 
@@ -193,49 +167,17 @@ namespace DevExpress.XtraEditors.Controls
         public CheckState State { get; }
     }
     public delegate void ItemCheckEventHandler(object sender, ItemCheckEventArgs e);
-    public class ItemCheckingEventArgs : CancelEventArgs
-    {
-        public ItemCheckingEventArgs(int index, CheckState newValue, CheckState oldValue) { Index = index; NewValue = newValue; OldValue = oldValue; }
-        public int Index { get; }
-        public CheckState NewValue { get; set; }
-        public CheckState OldValue { get; }
-    }
-    public delegate void ItemCheckingEventHandler(object sender, ItemCheckingEventArgs e);
 
     public class QueryProcessKeyEventArgs : EventArgs
     {
         public QueryProcessKeyEventArgs(Keys keyData) { KeyData = keyData; }
         public Keys KeyData { get; }
-        public bool IsProcessKey { get; set; }
+        public bool IsNeededKey { get; set; }
     }
+    public delegate void QueryProcessKeyEventHandler(object sender, QueryProcessKeyEventArgs e);
 
-    public class CustomDisplayTextEventArgs : EventArgs
-    {
-        public CustomDisplayTextEventArgs(object value, string displayText) { Value = value; DisplayText = displayText; }
-        public object Value { get; }
-        public string DisplayText { get; set; }
-    }
-    public delegate void CustomDisplayTextEventHandler(object sender, CustomDisplayTextEventArgs e);
 
-    public class ConvertEditValueEventArgs : EventArgs
-    {
-        public ConvertEditValueEventArgs(object value) { Value = value; }
-        public object Value { get; set; }
-        public bool Handled { get; set; }
-    }
-    public delegate void ConvertEditValueEventHandler(object sender, ConvertEditValueEventArgs e);
 
-    public class InvalidValueExceptionEventArgs : EventArgs
-    {
-        public InvalidValueExceptionEventArgs(string errorText, Exception e, object value) { ErrorText = errorText; Exception = e; Value = value; }
-        public string ErrorText { get; set; }
-        public Exception Exception { get; }
-        public object Value { get; }
-        public ExceptionMode ExceptionMode { get; set; }
-        public string WindowCaption { get; set; }
-        public string WindowText { get; set; }
-    }
-    public delegate void InvalidValueExceptionEventHandler(object sender, InvalidValueExceptionEventArgs e);
 
     public class QueryResultValueEventArgs : EventArgs { public object Value { get; set; } }
     public delegate void QueryResultValueEventHandler(object sender, QueryResultValueEventArgs e);
@@ -275,7 +217,6 @@ namespace DevExpress.XtraEditors.Controls
     {
         public void AddRange(LookUpColumnInfo[] columns) { foreach (var c in columns) Add(c); }
         public LookUpColumnInfo this[string fieldName] { get { foreach (var c in this) if (string.Equals(c.FieldName, fieldName, StringComparison.OrdinalIgnoreCase)) return c; return null; } }
-        public int VisibleCount { get { int n = 0; foreach (var c in this) if (c.Visible) n++; return n; } }
     }
 
     public class RadioGroupItem
@@ -330,16 +271,6 @@ namespace DevExpress.XtraEditors.Controls
         public int ImageIndex { get; set; } = -1;
         public override string ToString() => Description ?? "";
     }
-    public class ImageListBoxItem : ListBoxItem
-    {
-        public ImageListBoxItem() { }
-        public ImageListBoxItem(object value) : base(value) { }
-        public ImageListBoxItem(object value, int imageIndex) : base(value) { ImageIndex = imageIndex; }
-        public ImageListBoxItem(object value, string description, int imageIndex) : this(value, imageIndex) { Description = description; }
-        public string Description { get; set; }
-        public int ImageIndex { get; set; } = -1;
-        public override string ToString() => Description ?? base.ToString();
-    }
     public class CheckedListBoxItem : ListBoxItem
     {
         public CheckedListBoxItem() { }
@@ -387,13 +318,5 @@ namespace DevExpress.XtraEditors.Controls
         public CheckedListBoxItem Add(object value, bool isChecked) { var i = new CheckedListBoxItem(value, isChecked); base.Add(i); return i; }
         public CheckedListBoxItem Add(object value, string description) { var i = new CheckedListBoxItem(value, description); base.Add(i); return i; }
         public CheckedListBoxItem Add(object value, string description, CheckState state, bool enabled) { var i = new CheckedListBoxItem(value, description, state, enabled); base.Add(i); return i; }
-        public CheckedListBoxItem this[object value] { get { foreach (var i in this) if (Equals(i.Value, value)) return i; return null; } }
-        public string GetCheckedValues() { var l = new List<string>(); foreach (var i in this) if (i.CheckState == CheckState.Checked) l.Add(Convert.ToString(i.Value)); return string.Join(", ", l); }
     }
-    public class ImageListBoxItemCollection : ListItemCollection<ImageListBoxItem>
-    {
-        public ImageListBoxItem Add(object value) { var i = new ImageListBoxItem(value); base.Add(i); return i; }
-        public ImageListBoxItem Add(object value, int imageIndex) { var i = new ImageListBoxItem(value, imageIndex); base.Add(i); return i; }
-    }
-    public class ListBoxItemCollection : ListItemCollection<object> { }
 }

@@ -56,45 +56,52 @@ namespace DevExpress.XtraEditors
 
     public class BaseEdit : Control
     {
-        readonly RepositoryItem properties;
+        RepositoryItem properties;
         object editValue;
         public BaseEdit()
         {
             properties = CreateRepositoryItem();
             properties.OwnerEdit = this;
             properties.Loaded();
-            properties.Appearance.Changed += (s, e) => properties.Appearance.ApplyTo(this);
-            SetStyle(ControlStyles.Selectable, true);
+            properties.Appearance.Changed += (s, e) => OnAppearanceChanged();
+            SetStyle(ControlStyles.Selectable | ControlStyles.SupportsTransparentBackColor, true);
+            base.TabStop = false;
             Size = new Size(100, 20);
         }
+        bool tabStop = true;
+        public new bool TabStop { get => tabStop; set { tabStop = value; foreach (Control c in Controls) if (!(c is EditorButtonControl)) c.TabStop = value; } }
+        protected override void OnControlAdded(ControlEventArgs e) { base.OnControlAdded(e); if (!(e.Control is EditorButtonControl)) e.Control.TabStop = tabStop; }
         protected virtual RepositoryItem CreateRepositoryItem() => new RepositoryItem();
         public RepositoryItem Properties => properties;
+        internal void Attach(RepositoryItem item)
+        {
+            properties = item; item.OwnerEdit = this;
+            item.Appearance.Changed += (s, e) => { if (properties == item) OnAppearanceChanged(); };
+            OnAppearanceChanged();
+            OnPropertiesChanged();
+        }
         public virtual string EditorTypeName => properties.EditorTypeName;
         public bool IsReady => IsHandleCreated || Parent != null;
         DevExpress.XtraEditors.ViewInfo.BaseEditViewInfo viewInfo;
         protected internal DevExpress.XtraEditors.ViewInfo.BaseEditViewInfo ViewInfo => viewInfo ?? (viewInfo = CreateViewInfo());
         public virtual object EditValue { get => editValue; set => ChangeEditValue(value, false); }
-        public object OldEditValue { get; private set; }
         public bool IsModified { get; set; }
-        public string ErrorText { get; set; } = "";
-        public Image ErrorImage { get; set; }
-        public ErrorIconAlignment ErrorIconAlignment { get; set; }
-        public string ToolTip { get; set; } = "";
-        public string ToolTipTitle { get; set; } = "";
-        public ToolTipIconType ToolTipIconType { get; set; }
-        public ToolTipController ToolTipController { get; set; }
+        static readonly ErrorProvider errors = new ErrorProvider { BlinkStyle = ErrorBlinkStyle.NeverBlink };
+        string errorText = "";
+        public string ErrorText { get => errorText; set { errorText = value ?? ""; errors.SetError(this, errorText); } }
+        string toolTip = "";
+        public string ToolTip { get => toolTip; set { toolTip = value ?? ""; Look.Tip(this, toolTip); } }
+        ToolTipController toolTipController;
+        public ToolTipController ToolTipController { get => toolTipController; set { toolTipController = value; value?.Attach(this); } }
         public SuperToolTip SuperTip { get; set; }
         public bool EnterMoveNextControl { get; set; }
-        public bool InplaceType { get; set; }
         public BorderStyles BorderStyle { get => properties.BorderStyle; set => properties.BorderStyle = value; }
         public bool ReadOnly { get => properties.ReadOnly; set => properties.ReadOnly = value; }
         public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel => properties.LookAndFeel;
         public virtual bool EditorContainsFocus => ContainsFocus;
         public bool IsEditorActive => ContainsFocus;
-        public bool IsLoading => false;
-        public bool AllowHtmlTextInToolTip { get; set; }
         public virtual string DisplayText => properties.GetDisplayText(editValue);
-        public override string Text { get => DisplayText; set => EditValue = value; }
+        public override string Text { get => DisplayText ?? ""; set => EditValue = value; }
         public DevExpress.XtraEditors.ViewInfo.BaseEditViewInfo GetViewInfo() => CreateViewInfo();
         protected virtual DevExpress.XtraEditors.ViewInfo.BaseEditViewInfo CreateViewInfo() => new DevExpress.XtraEditors.ViewInfo.BaseEditViewInfo(this) { EditValue = EditValue };
         public DevExpress.Utils.Menu.IDXMenuManager MenuManager { get; set; }
@@ -105,25 +112,19 @@ namespace DevExpress.XtraEditors
             var e = new ChangingEventArgs(editValue, value);
             OnEditValueChanging(e);
             if (e.Cancel) { UpdateDisplay(); return false; }
-            OldEditValue = editValue; editValue = e.NewValue;
+            editValue = e.NewValue;
             if (fromUser) { IsModified = true; properties.RaiseModified(this); }
             UpdateDisplay();
             properties.RaiseEditValueChanged(this);
             base.OnTextChanged(EventArgs.Empty);
             return true;
         }
+        protected virtual void OnAppearanceChanged() => properties.Appearance.ApplyTo(this);
         protected virtual void OnEditValueChanging(ChangingEventArgs e) => properties.RaiseEditValueChanging(this, e);
         protected virtual void UpdateDisplay() { }
         protected internal virtual void OnPropertiesChanged() { UpdateDisplay(); }
         public virtual void Reset() => EditValue = null;
-        public virtual bool DoValidate() { var e = new CancelEventArgs(); OnValidating(e); return !e.Cancel; }
-        public virtual bool DoValidate(PopupCloseMode mode) => DoValidate();
-        public void SendKey(object message, KeyPressEventArgs e) => OnKeyPress(e);
-        public void SendMouse(MouseEventArgs e) { }
         public virtual void SelectAll() { }
-        public void RefreshEditValue() => UpdateDisplay();
-        public void CancelUpdateEditValueOnEnter() { }
-        public void ForceClosePopup() { }
         protected override void OnValidating(CancelEventArgs e) { base.OnValidating(e); properties.RaiseValidating(this, e); }
         protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); FocusInner(); }
         protected virtual void FocusInner() { }
@@ -134,7 +135,7 @@ namespace DevExpress.XtraEditors
         protected override void OnKeyDown(KeyEventArgs e)
         {
             base.OnKeyDown(e); properties.RaiseKeyDown(this, e);
-            if (!e.Handled && EnterMoveNextControl && e.KeyCode == Keys.Enter) { Parent?.SelectNextControl(this, true, true, true, true); e.Handled = true; }
+            if (!e.Handled && EnterMoveNextControl && e.KeyCode == Keys.Enter) { Control from = this; foreach (Control c in Controls) if (c.ContainsFocus) from = c; FindForm()?.SelectNextControl(from, true, true, true, true); e.Handled = true; }
         }
         protected override void OnKeyUp(KeyEventArgs e) { base.OnKeyUp(e); properties.RaiseKeyUp(this, e); }
         protected override void OnKeyPress(KeyPressEventArgs e) { base.OnKeyPress(e); properties.RaiseKeyPress(this, e); }
@@ -150,18 +151,24 @@ namespace DevExpress.XtraEditors
             inner.MouseMove += (s, e) => OnMouseMove(e);
             inner.MouseEnter += (s, e) => OnMouseEnter(e);
             inner.MouseLeave += (s, e) => OnMouseLeave(e);
+            inner.MouseHover += (s, e) => OnMouseHover(e);
             inner.Click += (s, e) => OnClick(e);
             inner.DoubleClick += (s, e) => OnDoubleClick(e);
+            inner.GotFocus += (s, e) => InnerGotFocus(e);
+            inner.LostFocus += (s, e) => base.OnLostFocus(e);
+            inner.DragEnter += (s, e) => OnDragEnter(e);
+            inner.DragOver += (s, e) => OnDragOver(e);
+            inner.DragDrop += (s, e) => OnDragDrop(e);
+            inner.DragLeave += (s, e) => OnDragLeave(e);
         }
+        void InnerGotFocus(EventArgs e) => base.OnGotFocus(e);
+        public override bool AllowDrop { get => base.AllowDrop; set { base.AllowDrop = value; foreach (Control c in Controls) c.AllowDrop = value; } }
 
         public event EventHandler EditValueChanged { add => properties.EditValueChanged += value; remove => properties.EditValueChanged -= value; }
         public event ChangingEventHandler EditValueChanging { add => properties.EditValueChanging += value; remove => properties.EditValueChanging -= value; }
-        public event CustomDisplayTextEventHandler CustomDisplayText { add => properties.CustomDisplayText += value; remove => properties.CustomDisplayText -= value; }
-        public event ConvertEditValueEventHandler ParseEditValue { add => properties.ParseEditValue += value; remove => properties.ParseEditValue -= value; }
-        public event ConvertEditValueEventHandler FormatEditValue { add => properties.FormatEditValue += value; remove => properties.FormatEditValue -= value; }
         public event EventHandler Modified { add => properties.Modified += value; remove => properties.Modified -= value; }
-        public event InvalidValueExceptionEventHandler InvalidValue;
-        internal void RaiseInvalidValue(InvalidValueExceptionEventArgs e) => InvalidValue?.Invoke(this, e);
+        public event QueryProcessKeyEventHandler QueryProcessKey { add => properties.QueryProcessKey += value; remove => properties.QueryProcessKey -= value; }
+        protected override bool IsInputKey(Keys keyData) => properties.RaiseQueryProcessKey(this, keyData) || base.IsInputKey(keyData);
     }
 
     public class TextEdit : BaseEdit
@@ -178,14 +185,19 @@ namespace DevExpress.XtraEditors
             OnPropertiesChanged();
         }
         protected virtual TextBox CreateBox() => new TextBox();
+        protected override void OnAppearanceChanged()
+        {
+            base.OnAppearanceChanged();
+            if (box == null) return;
+            var a = Properties.Appearance.Options.UseTextOptions ? Properties.Appearance.TextOptions.HAlignment : Properties.TextAlignment;
+            box.TextAlign = a == HorzAlignment.Center ? HorizontalAlignment.Center : a == HorzAlignment.Far ? HorizontalAlignment.Right : HorizontalAlignment.Left;
+        }
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemTextEdit();
         public new RepositoryItemTextEdit Properties => (RepositoryItemTextEdit)base.Properties;
         public TextBox MaskBox => box;
         protected virtual void OnBoxTextChanged()
         {
-            object v = box.Text;
-            v = Properties.RaiseParse(this, v);
-            ChangeEditValue(v, true);
+            ChangeEditValue(box.Text, true);
         }
         protected override void UpdateDisplay()
         {
@@ -199,14 +211,14 @@ namespace DevExpress.XtraEditors
             box.ReadOnly = p.ReadOnly;
             box.MaxLength = p.MaxLength > 0 ? p.MaxLength : 32767;
             box.PasswordChar = p.PasswordChar;
-            box.UseSystemPasswordChar = p.UseSystemPasswordChar;
-            box.CharacterCasing = p.CharacterCasing;
+            box.HideSelection = p.HideSelection;
+            OnAppearanceChanged();
             box.BorderStyle = p.BorderStyle == BorderStyles.NoBorder ? System.Windows.Forms.BorderStyle.None : System.Windows.Forms.BorderStyle.FixedSingle;
             if (p.ContextMenuStrip != null) box.ContextMenuStrip = p.ContextMenuStrip;
             UpdateDisplay();
         }
         protected override void FocusInner() { if (box.Visible) box.Focus(); }
-        protected override void OnBackColorChanged(EventArgs e) { base.OnBackColorChanged(e); box.BackColor = BackColor; }
+        protected override void OnBackColorChanged(EventArgs e) { base.OnBackColorChanged(e); if (BackColor.A == 255) box.BackColor = BackColor; }
         protected override void OnForeColorChanged(EventArgs e) { base.OnForeColorChanged(e); box.ForeColor = ForeColor; }
         protected override void OnFontChanged(EventArgs e) { base.OnFontChanged(e); box.Font = Font; }
         public override bool EditorContainsFocus => box.Focused || base.EditorContainsFocus;
@@ -218,13 +230,8 @@ namespace DevExpress.XtraEditors
         public void DeselectAll() => box.DeselectAll();
         public void Copy() => box.Copy();
         public void Cut() => box.Cut();
-        public void Paste() => box.Paste();
-        public void Undo() => box.Undo();
-        public bool CanUndo => box.CanUndo;
         public void ScrollToCaret() => box.ScrollToCaret();
         public void AppendText(string text) => box.AppendText(text);
-        public int GetCharIndexFromPosition(Point p) => box.GetCharIndexFromPosition(p);
-        public Point GetPositionFromCharIndex(int i) => box.GetPositionFromCharIndex(i);
         public new bool Focus() => box.Focus();
     }
 
@@ -232,7 +239,9 @@ namespace DevExpress.XtraEditors
     {
         readonly List<Button> buttons = new List<Button>();
         readonly Dictionary<EditorButton, Button> map = new Dictionary<EditorButton, Button>();
+        internal bool upperHalf = true;
         public ButtonEdit() { OnPropertiesChanged(); }
+        protected override void OnHandleCreated(EventArgs e) { Properties.EnsureDefaults(); base.OnHandleCreated(e); }
         internal Rectangle ButtonBounds(EditorButton b) => map.TryGetValue(b, out var c) ? c.Bounds : Rectangle.Empty;
         protected override DevExpress.XtraEditors.ViewInfo.BaseEditViewInfo CreateViewInfo() => new DevExpress.XtraEditors.ViewInfo.ButtonEditViewInfo(this) { EditValue = EditValue };
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemButtonEdit();
@@ -251,10 +260,13 @@ namespace DevExpress.XtraEditors
                 var eb = p.Buttons[i];
                 if (!eb.Visible) continue;
                 var img = eb.ImageOptions.Image;
-                var b = new Button { Dock = eb.IsLeft ? DockStyle.Left : DockStyle.Right, Width = eb.Width > 0 ? eb.Width : (img != null ? img.Width + 6 : Math.Max(18, TextRenderer.MeasureText(eb.Glyph(), Font).Width + 8)),
-                    Text = img != null ? "" : eb.Glyph(), Image = img, Enabled = eb.Enabled, TabStop = false, FlatStyle = FlatStyle.Flat, Margin = Padding.Empty, Padding = Padding.Empty };
+                var b = new EditorButtonControl(eb) { Dock = eb.IsLeft ? DockStyle.Left : DockStyle.Right, Width = eb.Width > 0 ? eb.Width : (img != null ? img.Width + 6 : 18),
+                    Image = img, Enabled = eb.Enabled, TabStop = false, FlatStyle = FlatStyle.Flat, Margin = Padding.Empty, Padding = Padding.Empty };
+                if (img == null && eb.Kind == ButtonPredefines.Glyph && eb.Caption.Length > 0) { b.Text = eb.Caption; b.Width = Math.Max(b.Width, TextRenderer.MeasureText(eb.Caption, Font).Width + 8); }
                 b.FlatAppearance.BorderSize = 1;
-                b.Click += (s, e) => PerformClick(eb);
+                if (!string.IsNullOrEmpty(eb.ToolTip)) Look.Tip(b, eb.ToolTip);
+                b.Spin = this is BaseSpinEdit;
+                b.Click += (s, e) => { upperHalf = b.UpperHalf; PerformClick(eb); };
                 buttons.Add(b); map[eb] = b; Controls.Add(b);
             }
             if (box.Visible) box.BringToFront();
@@ -269,6 +281,48 @@ namespace DevExpress.XtraEditors
         protected virtual void OnButtonClick(ButtonPressedEventArgs e) => Properties.RaiseButtonClick(this, e);
         public event ButtonPressedEventHandler ButtonClick { add => Properties.ButtonClick += value; remove => Properties.ButtonClick -= value; }
         public event ButtonPressedEventHandler ButtonPressed { add => Properties.ButtonPressed += value; remove => Properties.ButtonPressed -= value; }
+    }
+
+    internal sealed class EditorButtonControl : Button
+    {
+        readonly EditorButton button;
+        internal bool Spin, UpperHalf;
+        public EditorButtonControl(EditorButton button) { this.button = button; }
+        protected override void OnMouseDown(MouseEventArgs e) { UpperHalf = e.Y < Height / 2; base.OnMouseDown(e); }
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            if (Image != null || Text.Length > 0) return;
+            var c = new Point(Width / 2, Height / 2);
+            var g = e.Graphics; var br = Enabled ? SystemBrushes.ControlText : SystemBrushes.GrayText;
+            g.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.AntiAlias;
+            if (Spin && button.Kind != ButtonPredefines.SpinUp && button.Kind != ButtonPredefines.SpinDown)
+            {
+                g.FillPolygon(br, new[] { new Point(c.X - 3, c.Y - 2), new Point(c.X + 3, c.Y - 2), new Point(c.X, c.Y - 5) });
+                g.FillPolygon(br, new[] { new Point(c.X - 3, c.Y + 2), new Point(c.X + 3, c.Y + 2), new Point(c.X, c.Y + 5) });
+                return;
+            }
+            switch (button.Kind)
+            {
+                case ButtonPredefines.Combo: case ButtonPredefines.DropDown: case ButtonPredefines.Down: case ButtonPredefines.SpinDown:
+                    g.FillPolygon(br, new[] { new Point(c.X - 4, c.Y - 2), new Point(c.X + 4, c.Y - 2), new Point(c.X, c.Y + 2) }); break;
+                case ButtonPredefines.Up: case ButtonPredefines.SpinUp:
+                    g.FillPolygon(br, new[] { new Point(c.X - 4, c.Y + 2), new Point(c.X + 4, c.Y + 2), new Point(c.X, c.Y - 2) }); break;
+                case ButtonPredefines.Left: case ButtonPredefines.SpinLeft:
+                    g.FillPolygon(br, new[] { new Point(c.X + 2, c.Y - 4), new Point(c.X + 2, c.Y + 4), new Point(c.X - 2, c.Y) }); break;
+                case ButtonPredefines.Right: case ButtonPredefines.SpinRight:
+                    g.FillPolygon(br, new[] { new Point(c.X - 2, c.Y - 4), new Point(c.X - 2, c.Y + 4), new Point(c.X + 2, c.Y) }); break;
+                case ButtonPredefines.Ellipsis:
+                    for (int i = -1; i <= 1; i++) g.FillRectangle(br, c.X + i * 4 - 1, c.Y + 2, 2, 2); break;
+                case ButtonPredefines.Clear: case ButtonPredefines.Delete: case ButtonPredefines.Close:
+                    using (var p = new Pen(br, 1.6f)) { g.DrawLine(p, c.X - 3, c.Y - 3, c.X + 3, c.Y + 3); g.DrawLine(p, c.X + 3, c.Y - 3, c.X - 3, c.Y + 3); } break;
+                case ButtonPredefines.Plus: g.FillRectangle(br, c.X - 4, c.Y - 1, 8, 2); g.FillRectangle(br, c.X - 1, c.Y - 4, 2, 8); break;
+                case ButtonPredefines.Minus: g.FillRectangle(br, c.X - 4, c.Y - 1, 8, 2); break;
+                case ButtonPredefines.OK: using (var p = new Pen(br, 1.6f)) g.DrawLines(p, new[] { new Point(c.X - 4, c.Y), new Point(c.X - 1, c.Y + 3), new Point(c.X + 4, c.Y - 3) }); break;
+                case ButtonPredefines.Search: using (var p = new Pen(br, 1.4f)) { g.DrawEllipse(p, c.X - 4, c.Y - 4, 6, 6); g.DrawLine(p, c.X + 1, c.Y + 1, c.X + 4, c.Y + 4); } break;
+                case ButtonPredefines.Redo: case ButtonPredefines.Undo: using (var p = new Pen(br, 1.4f)) g.DrawArc(p, c.X - 4, c.Y - 4, 8, 8, 30, 300); break;
+            }
+        }
     }
 
     public abstract class PopupBaseEdit : ButtonEdit, DevExpress.Utils.Win.IPopupControl
@@ -326,7 +380,6 @@ namespace DevExpress.XtraEditors
         public event EventHandler Popup { add => Properties.Popup += value; remove => Properties.Popup -= value; }
         public event CloseUpEventHandler CloseUp { add => Properties.CloseUp += value; remove => Properties.CloseUp -= value; }
         public event ClosedEventHandler Closed { add => Properties.Closed += value; remove => Properties.Closed -= value; }
-        public event CancelEventHandler QueryCloseUp { add => Properties.QueryCloseUp += value; remove => Properties.QueryCloseUp -= value; }
         protected ListBox MakeList(IList items, int selected, int rows)
         {
             var lb = new ListBox { BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle, IntegralHeight = false, Font = Font };
@@ -393,11 +446,6 @@ namespace DevExpress.XtraEditors
         public object Value { get => EditValue; set => EditValue = value; }
     }
 
-    public class FontEdit : ComboBoxEdit
-    {
-        protected override RepositoryItem CreateRepositoryItem() { var p = new RepositoryItemFontEdit(); foreach (var f in FontFamily.Families) p.Items.Add(f.Name); return p; }
-        public new RepositoryItemFontEdit Properties => (RepositoryItemFontEdit)base.Properties;
-    }
 
     public class LookUpEditBase : PopupBaseEdit
     {
@@ -406,6 +454,11 @@ namespace DevExpress.XtraEditors
         protected override Control CreatePopupContent() => null;
         public object GetSelectedDataRow() => Properties.GetDataSourceRowByKeyValue(EditValue);
         public int ItemIndex { get => Properties.GetIndexByKeyValue(EditValue); set => ChangeEditValue(value < 0 ? null : Properties.GetDataSourceValue(Properties.ValueMember, value), false); }
+        public override string Text
+        {
+            get => base.Text;
+            set { var key = string.IsNullOrEmpty(value) ? null : Properties.GetKeyValueByDisplayValue(value); EditValue = key ?? (string.IsNullOrEmpty(value) ? null : value); }
+        }
         public string AutoSearchText { get; set; } = "";
         protected override void OnBoxTextChanged()
         {
@@ -441,9 +494,6 @@ namespace DevExpress.XtraEditors
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemLookUpEdit();
         public new RepositoryItemLookUpEdit Properties => (RepositoryItemLookUpEdit)base.Properties;
         protected override Popup.PopupBaseForm CreatePopupForm() => new Popup.PopupLookUpEditForm(this);
-        public object GetColumnValue(string fieldName) => ListHelper.Value(GetSelectedDataRow(), fieldName);
-        public object GetColumnValue(LookUpColumnInfo column) => GetColumnValue(column.FieldName);
-        public event EventHandler ListChanged { add => Properties.ListChanged += value; remove => Properties.ListChanged -= value; }
         protected override Control CreatePopupContent()
         {
             var p = Properties; var l = p.List ?? new ArrayList();
@@ -508,7 +558,8 @@ namespace DevExpress.XtraEditors
         {
             base.OnButtonClick(e);
             if (Properties.ReadOnly) return;
-            if (e.Button.Kind == ButtonPredefines.SpinUp) Spin(true); else if (e.Button.Kind == ButtonPredefines.SpinDown) Spin(false);
+            var k = e.Button.Kind;
+            if (k == ButtonPredefines.SpinUp) Spin(true); else if (k == ButtonPredefines.SpinDown) Spin(false); else if (e.Button.Index == 0 && k == ButtonPredefines.Ellipsis) Spin(upperHalf);
         }
         protected override void OnKeyDown(KeyEventArgs e)
         {
@@ -570,31 +621,23 @@ namespace DevExpress.XtraEditors
         {
             base.OnPropertiesChanged();
             if (box == null) return;
-            box.ScrollBars = Properties.ScrollBars; box.WordWrap = Properties.WordWrap; box.AcceptsReturn = Properties.AcceptsReturn; box.AcceptsTab = Properties.AcceptsTab;
+            box.ScrollBars = Properties.ScrollBars; box.WordWrap = Properties.WordWrap;
         }
         protected override DevExpress.XtraEditors.ViewInfo.BaseEditViewInfo CreateViewInfo() => new DevExpress.XtraEditors.ViewInfo.MemoEditViewInfo(this) { EditValue = EditValue };
+        public bool UseOptimizedRendering { get; set; }
         public string[] Lines { get => box.Lines; set => EditValue = string.Join(Environment.NewLine, value); }
     }
 
-    public class MemoExEdit : PopupBaseEdit
-    {
-        TextBox memo;
-        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemMemoExEdit();
-        public new RepositoryItemMemoExEdit Properties => (RepositoryItemMemoExEdit)base.Properties;
-        protected override Control CreatePopupContent() => memo = new TextBox { Multiline = true, ScrollBars = Properties.ScrollBars, WordWrap = Properties.WordWrap, Text = Convert.ToString(EditValue), Size = new Size(Math.Max(Width, 200), 120) };
-        protected internal override object PopupResult() => memo.Text;
-    }
 
     public class HyperLinkEdit : ButtonEdit
     {
         public HyperLinkEdit()
         {
             box.ForeColor = Color.Blue; box.Font = new Font(box.Font, FontStyle.Underline); box.Cursor = Cursors.Hand; box.ReadOnly = true;
-            box.Click += (s, e) => { if (Properties.SingleClick) ShowBrowser(); };
-            box.DoubleClick += (s, e) => { if (!Properties.SingleClick) ShowBrowser(); };
+            box.Click += (s, e) => ShowBrowser();
             box.KeyDown += (s, e) => { if (Properties.StartKey != null && e.KeyCode == Properties.StartKey.Key && e.KeyCode != Keys.None) ShowBrowser(); };
         }
-        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemHyperLinkEdit { SingleClick = true };
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemHyperLinkEdit();
         public new RepositoryItemHyperLinkEdit Properties => (RepositoryItemHyperLinkEdit)base.Properties;
         protected internal override void OnPropertiesChanged() { base.OnPropertiesChanged(); if (box != null) box.ReadOnly = true; }
         public void ShowBrowser()
@@ -644,7 +687,7 @@ namespace DevExpress.XtraEditors
             get => base.EditValue;
             set { var old = CheckState; base.EditValue = value; if (old != CheckState) Properties.RaiseCheckedChanged(this); }
         }
-        public override string Text { get => Properties.Caption; set => Properties.Caption = value; }
+        public override string Text { get => Properties.Caption ?? ""; set => Properties.Caption = value; }
         protected override void UpdateDisplay()
         {
             if (check == null) return;
@@ -660,10 +703,8 @@ namespace DevExpress.XtraEditors
         protected override void FocusInner() => check.Focus();
         protected override void OnForeColorChanged(EventArgs e) { base.OnForeColorChanged(e); check.ForeColor = ForeColor; }
         protected override void OnFontChanged(EventArgs e) { base.OnFontChanged(e); check.Font = Font; }
-        public void Toggle() => Checked = !Checked;
         public event EventHandler CheckedChanged { add => Properties.CheckedChanged += value; remove => Properties.CheckedChanged -= value; }
         public event EventHandler CheckStateChanged { add => Properties.CheckStateChanged += value; remove => Properties.CheckStateChanged -= value; }
-        public event QueryCheckStateByValueEventHandler QueryCheckStateByValue { add => Properties.QueryCheckStateByValue += value; remove => Properties.QueryCheckStateByValue -= value; }
     }
 
     public class RadioGroup : BaseEdit
@@ -757,16 +798,6 @@ namespace DevExpress.XtraEditors
             using (var d = new OpenFileDialog { Filter = "Images|*.bmp;*.jpg;*.jpeg;*.png;*.gif;*.tif;*.tiff;*.ico|All files|*.*" })
                 if (d.ShowDialog(this) == DialogResult.OK) Image = Image.FromFile(d.FileName);
         }
-        public void SaveImage()
-        {
-            if (Image == null) return;
-            using (var d = new SaveFileDialog { Filter = "PNG|*.png" })
-                if (d.ShowDialog(this) == DialogResult.OK) Image.Save(d.FileName);
-        }
-        public void CopyImage() { if (Image != null) Clipboard.SetImage(Image); }
-        public void PasteImage() { if (Clipboard.ContainsImage()) Image = Clipboard.GetImage(); }
-        public void CutImage() { CopyImage(); Image = null; }
-        public event EventHandler ImageChanged { add => Properties.EditValueChanged += value; remove => Properties.EditValueChanged -= value; }
     }
 
     public class PopupContainerEdit : PopupBaseEdit
@@ -783,9 +814,7 @@ namespace DevExpress.XtraEditors
             return c;
         }
         protected internal override object PopupResult() => Properties.RaiseQueryResultValue(this, EditValue);
-        public override string DisplayText => Properties.RaiseQueryDisplayText(this, EditValue, base.DisplayText);
         public event QueryResultValueEventHandler QueryResultValue { add => Properties.QueryResultValue += value; remove => Properties.QueryResultValue -= value; }
-        public event QueryDisplayTextEventHandler QueryDisplayText { add => Properties.QueryDisplayText += value; remove => Properties.QueryDisplayText -= value; }
     }
 
     public class CheckedComboBoxEdit : PopupContainerEdit
@@ -821,7 +850,7 @@ namespace DevExpress.XtraEditors
             ChangeEditValue(CheckedValues(), false);
         }
         public override object EditValue { get => base.EditValue; set => SetEditValue(value); }
-        public new void RefreshEditValue() => ChangeEditValue(CheckedValues(), false);
+        public void RefreshEditValue() => ChangeEditValue(CheckedValues(), false);
         public void CheckAll() { foreach (var i in Properties.Items) i.CheckState = CheckState.Checked; RefreshEditValue(); }
         public void SetItemChecked(int index, bool value) { Properties.Items[index].CheckState = value ? CheckState.Checked : CheckState.Unchecked; RefreshEditValue(); }
         public event ItemCheckEventHandler ItemCheck { add => Properties.ItemCheck += value; remove => Properties.ItemCheck -= value; }
@@ -831,14 +860,13 @@ namespace DevExpress.XtraEditors
     {
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemColorEdit();
         public new RepositoryItemColorEdit Properties => (RepositoryItemColorEdit)base.Properties;
-        public Color Color { get => EditValue is Color c ? c : (EditValue is int i ? Color.FromArgb(i) : Color.Empty); set => EditValue = Properties.StoreColorAsInteger ? (object)value.ToArgb() : value; }
+        public Color Color { get => EditValue is Color c ? c : (EditValue is int i ? Color.FromArgb(i) : Color.Empty); set => EditValue = value; }
         protected override Control CreatePopupContent()
         {
             using (var d = new ColorDialog { Color = Color, FullOpen = true })
                 if (d.ShowDialog(this) == DialogResult.OK) Color = d.Color;
             return null;
         }
-        public event EventHandler ColorChanged { add => Properties.EditValueChanged += value; remove => Properties.EditValueChanged -= value; }
     }
     public class ColorPickEdit : ColorEdit
     {
@@ -853,7 +881,6 @@ namespace DevExpress.XtraEditors
         {
             bar = new TrackBar { Dock = DockStyle.Fill, AutoSize = false };
             bar.ValueChanged += (s, e) => { if (!Equals(EditValue, bar.Value)) { ChangeEditValue(bar.Value, true); Properties.RaiseValueChanged(this); } };
-            bar.Scroll += (s, e) => Properties.RaiseScroll(this);
             Forward(bar);
             Controls.Add(bar);
             base.EditValue = 0;
@@ -867,12 +894,10 @@ namespace DevExpress.XtraEditors
         {
             if (bar == null) return;
             var p = Properties;
-            bar.Minimum = p.Minimum; bar.Maximum = Math.Max(p.Minimum, p.Maximum); bar.SmallChange = p.SmallChange; bar.LargeChange = p.LargeChange;
-            bar.TickFrequency = p.TickFrequency; bar.TickStyle = p.TickStyle; bar.Orientation = p.Orientation;
+            bar.Minimum = p.Minimum; bar.Maximum = Math.Max(p.Minimum, p.Maximum); bar.Orientation = p.Orientation;
             UpdateDisplay();
         }
         public event EventHandler ValueChanged { add => Properties.ValueChanged += value; remove => Properties.ValueChanged -= value; }
-        public event EventHandler Scroll { add => Properties.Scroll += value; remove => Properties.Scroll -= value; }
     }
     public class ZoomTrackBarControl : TrackBarControl
     {
@@ -891,21 +916,12 @@ namespace DevExpress.XtraEditors
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemProgressBar();
         public new RepositoryItemProgressBar Properties => (RepositoryItemProgressBar)base.Properties;
         public int Position { get => EditValue == null || EditValue is DBNull ? 0 : Convert.ToInt32(EditValue); set => EditValue = value; }
-        public void PerformStep() => Position = Math.Min(Properties.Maximum, Position + Properties.Step);
-        public void Increment(int value) => Position = Math.Min(Properties.Maximum, Position + value);
         protected override void UpdateDisplay() { if (bar != null) { bar.Minimum = Properties.Minimum; bar.Maximum = Math.Max(Properties.Minimum, Properties.Maximum); bar.Value = Math.Max(bar.Minimum, Math.Min(bar.Maximum, Position)); } }
         protected internal override void OnPropertiesChanged() => UpdateDisplay();
-        public event EventHandler PositionChanged { add => Properties.EditValueChanged += value; remove => Properties.EditValueChanged -= value; }
-    }
-    public class MarqueeProgressBarControl : ProgressBarControl
-    {
-        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemMarqueeProgressBar();
-        public new RepositoryItemMarqueeProgressBar Properties => (RepositoryItemMarqueeProgressBar)base.Properties;
     }
 
     public enum TokenEditMode { Default, Manual, TokenList }
     public enum TokenEditAutoHeightMode { Default, Expand, RestrictedExpand }
-    public enum TokenEditValueType { String, List }
     public class TokenEditToken
     {
         public TokenEditToken() { }
@@ -917,7 +933,6 @@ namespace DevExpress.XtraEditors
     }
     public class TokenEditTokenCollection : System.Collections.ObjectModel.Collection<TokenEditToken>
     {
-        public void AddToken(object value) => Add(new TokenEditToken(Convert.ToString(value), value));
         public void AddRange(TokenEditToken[] tokens) { foreach (var t in tokens) Add(t); }
     }
     public class TokenEditSeparatorCollection : List<string> { public void AddRange(string[] separators) => base.AddRange(separators); }
@@ -953,7 +968,7 @@ namespace DevExpress.XtraEditors
                 if (s.Trim().Length > 0 && Properties.RaiseValidateToken(this, s.Trim())) { var found = false; foreach (var t in Properties.Tokens) if (t.Description == s.Trim()) found = true; if (!found) Properties.Tokens.Add(new TokenEditToken(s.Trim())); }
             base.OnLeave(e);
         }
-        public List<TokenEditToken> SelectedItems { get { var l = new List<TokenEditToken>(); foreach (var s in box.Text.Split(',')) foreach (var t in Properties.Tokens) if (t.Description == s.Trim()) l.Add(t); return l; } }
+        public List<TokenEditToken> GetTokenList() => new List<TokenEditToken>(Properties.Tokens);
         public event TokenEditTokenClickEventHandler TokenClick { add => Properties.TokenClick += value; remove => Properties.TokenClick -= value; }
         public event TokenEditTokenClickEventHandler TokenDoubleClick { add => Properties.TokenDoubleClick += value; remove => Properties.TokenDoubleClick -= value; }
         public event TokenEditTokenRemovedEventHandler TokenRemoved { add => Properties.TokenRemoved += value; remove => Properties.TokenRemoved -= value; }

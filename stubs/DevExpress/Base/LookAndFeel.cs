@@ -19,14 +19,11 @@ namespace DevExpress.LookAndFeel
         public bool UseWindowsXPTheme { get; set; }
         public UserLookAndFeel ActiveLookAndFeel => UseDefaultLookAndFeel && this != Default ? Default : this;
         public string ActiveSkinName => ActiveLookAndFeel.SkinName;
-        public event EventHandler StyleChanged;
-        public void SetSkinStyle(string skinName) { SkinName = skinName; Style = LookAndFeelStyle.Skin; UseDefaultLookAndFeel = false; StyleChanged?.Invoke(this, EventArgs.Empty); }
-        public void SetDefaultStyle() { UseDefaultLookAndFeel = true; }
+        public void SetSkinStyle(string skinName) { SkinName = skinName; Style = LookAndFeelStyle.Skin; UseDefaultLookAndFeel = false; }
         public void Assign(UserLookAndFeel source)
         {
             if (source == null) return;
             SkinName = source.SkinName; Style = source.Style; UseDefaultLookAndFeel = source.UseDefaultLookAndFeel; UseWindowsXPTheme = source.UseWindowsXPTheme;
-            StyleChanged?.Invoke(this, EventArgs.Empty);
         }
     }
 
@@ -35,7 +32,6 @@ namespace DevExpress.LookAndFeel
         public DefaultLookAndFeel() { }
         public DefaultLookAndFeel(IContainer container) : this() { container?.Add(this); }
         public UserLookAndFeel LookAndFeel => UserLookAndFeel.Default;
-        public void EnableBonusSkins() { }
     }
 }
 
@@ -45,7 +41,9 @@ namespace DevExpress.Skins
     {
         public Color BackColor { get; set; } = SystemColors.Control;
         public Color ForeColor { get; set; } = SystemColors.ControlText;
+        public Color BackColor2 { get; set; } = SystemColors.Control;
         public Color GetBackColor() => BackColor;
+        public Color GetBackColor2() => BackColor2;
         public Color GetForeColor() => ForeColor;
     }
     public class SkinElement
@@ -53,7 +51,9 @@ namespace DevExpress.Skins
         public SkinElement(string name) { ElementName = name; }
         public string ElementName { get; }
         public SkinColor Color { get; } = new SkinColor();
+        public SkinPaddingEdges ContentMargins { get; } = new SkinPaddingEdges();
     }
+    public class SkinPaddingEdges { public int Left { get; set; } public int Right { get; set; } public int Top { get; set; } public int Bottom { get; set; } }
     public class Skin
     {
         readonly Dictionary<string, SkinElement> elements = new Dictionary<string, SkinElement>();
@@ -68,7 +68,6 @@ namespace DevExpress.Skins
         public static SkinManager Default { get; } = new SkinManager();
         public SkinContainerCollection Skins { get; } = new SkinContainerCollection { new SkinContainer("DevExpress Style") };
         public static void EnableFormSkins() { }
-        public static void EnableMdiFormSkins() { }
     }
     public static class CommonSkins
     {

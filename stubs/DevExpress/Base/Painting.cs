@@ -20,8 +20,22 @@ namespace DevExpress.Utils.Drawing
         public void FillRectangle(Brush brush, Rectangle r) => Graphics.FillRectangle(brush, r);
         public void DrawRectangle(Pen pen, Rectangle r) => Graphics.DrawRectangle(pen, r);
         public void DrawImage(Image image, Rectangle r) => Graphics.DrawImage(image, r);
-        public Brush GetSolidBrush(Color color) => new SolidBrush(color);
-        public Pen GetPen(Color color) => new Pen(color);
+        public void DrawString(string s, Font font, Brush brush, RectangleF r, StringFormatInfo format) => Graphics.DrawString(s, font, brush, r, format?.Value);
+    }
+
+    public class XtraBufferedGraphics : IDisposable
+    {
+        readonly BufferedGraphics buffer;
+        internal XtraBufferedGraphics(BufferedGraphics buffer) { this.buffer = buffer; }
+        public Graphics Graphics => buffer.Graphics;
+        public void Render() => buffer.Render();
+        public void Render(Graphics target) => buffer.Render(target);
+        public void Dispose() => buffer.Dispose();
+    }
+    public class XtraBufferedGraphicsManager
+    {
+        public static XtraBufferedGraphicsManager Current { get; } = new XtraBufferedGraphicsManager();
+        public XtraBufferedGraphics Allocate(Graphics target, Rectangle bounds) => new XtraBufferedGraphics(BufferedGraphicsManager.Current.Allocate(target, bounds));
     }
 
     public class ObjectInfoArgs
@@ -46,14 +60,12 @@ namespace DevExpress.Utils.Drawing
     {
         public virtual void DrawObject(ObjectInfoArgs e) { }
         public virtual Rectangle CalcBoundsByClientRectangle(ObjectInfoArgs e) => e.Bounds;
-        public virtual Rectangle GetObjectClientRectangle(ObjectInfoArgs e) => e.Bounds;
         public static void DrawObject(GraphicsCache cache, ObjectPainter painter, ObjectInfoArgs e) { e.Cache = cache; painter.DrawObject(e); }
     }
     public class BorderPainter : ObjectPainter
     {
         public override void DrawObject(ObjectInfoArgs e) { var r = e.Bounds; r.Width--; r.Height--; e.Graphics.DrawRectangle(SystemPens.ControlDark, r); }
         public override Rectangle CalcBoundsByClientRectangle(ObjectInfoArgs e) => Rectangle.Inflate(e.Bounds, 1, 1);
-        public override Rectangle GetObjectClientRectangle(ObjectInfoArgs e) => Rectangle.Inflate(e.Bounds, -1, -1);
     }
     public class ButtonObjectPainter : ObjectPainter
     {
@@ -141,7 +153,7 @@ namespace DevExpress.XtraEditors.Drawing
     }
     public class BaseEditPainter
     {
-        public virtual void Draw(ControlGraphicsInfoArgs info) => info.ViewInfo?.Appearance?.GetBackBrush(info.Cache);
+        public virtual void Draw(ControlGraphicsInfoArgs info) { }
     }
     public class TextEditPainter : BaseEditPainter { }
     public class ButtonEditPainter : TextEditPainter { }

@@ -9,13 +9,10 @@ namespace DevExpress.XtraEditors.Registrator
     public class EditorClassInfo
     {
         public EditorClassInfo(string name, Type editorType, Type propertiesType, Type viewInfoType, BaseEditPainter painter, bool designTimeVisible)
-        { Name = name; EditorType = editorType; PropertiesType = propertiesType; ViewInfoType = viewInfoType; Painter = painter; DesignTimeVisible = designTimeVisible; }
+        { Name = name; EditorType = editorType; Painter = painter; }
         public string Name { get; }
         public Type EditorType { get; }
-        public Type PropertiesType { get; }
-        public Type ViewInfoType { get; }
         public BaseEditPainter Painter { get; }
-        public bool DesignTimeVisible { get; }
     }
     public class EditorClassInfoCollection : Collection<EditorClassInfo>
     {
@@ -29,8 +26,7 @@ namespace DevExpress.XtraEditors.Registrator
     [AttributeUsage(AttributeTargets.Class)]
     public class UserRepositoryItemAttribute : Attribute
     {
-        public UserRepositoryItemAttribute(string registerMethodName) { RegisterMethodName = registerMethodName; }
-        public string RegisterMethodName { get; }
+        public UserRepositoryItemAttribute(string registerMethodName) { }
     }
 }
 
@@ -47,10 +43,8 @@ namespace DevExpress.Data
         readonly IList list;
         public DataController(IList list) { this.list = list ?? new ArrayList(); }
         public int VisibleListSourceRowCount => list.Count;
-        public int ListSourceRowCount => list.Count;
         public object GetListSourceRow(int row) => row >= 0 && row < list.Count ? list[row] : null;
         public object GetValueEx(int row, string fieldName) => DevExpress.XtraEditors.ListHelper.Value(GetListSourceRow(row), fieldName);
-        public object GetListSourceRowValue(int row, string fieldName) => GetValueEx(row, fieldName);
     }
 }
 

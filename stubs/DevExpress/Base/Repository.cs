@@ -14,7 +14,7 @@ using ItemCheckEventHandler = DevExpress.XtraEditors.Controls.ItemCheckEventHand
 
 namespace DevExpress.XtraEditors.Repository
 {
-    public class RepositoryItem : Component
+    public class RepositoryItem : Component, ISupportInitialize
     {
         int lockEvents;
         public RepositoryItem() { }
@@ -28,7 +28,6 @@ namespace DevExpress.XtraEditors.Repository
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public AppearanceObject AppearanceDisabled { get; } = new AppearanceObject();
         public AppearanceObject AppearanceReadOnly { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceFocused { get; } = new AppearanceObject();
         public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new DevExpress.LookAndFeel.UserLookAndFeel();
         bool readOnly;
         public bool ReadOnly { get => readOnly; set { readOnly = value; OwnerEdit?.OnPropertiesChanged(); } }
@@ -39,7 +38,6 @@ namespace DevExpress.XtraEditors.Repository
         public FormatInfo DisplayFormat { get; } = new FormatInfo();
         public FormatInfo EditFormat { get; } = new FormatInfo();
         public string NullText { get; set; } = "";
-        public ExportMode ExportMode { get; set; }
         public bool IsLockEvents => lockEvents > 0;
         public void LockEvents() => lockEvents++;
         public void UnLockEvents() { if (lockEvents > 0) lockEvents--; }
@@ -48,23 +46,24 @@ namespace DevExpress.XtraEditors.Repository
         public virtual void BeginInit() { }
         public virtual void EndInit() { if (OwnerEdit == null) OnLoaded(); }
         public virtual void Assign(RepositoryItem item) { }
-        public virtual BaseEdit CreateEditor() => new TextEdit();
+        public BaseEdit CreateEditor()
+        {
+            var type = DevExpress.XtraEditors.Registrator.EditorRegistrationInfo.Default.Editors[EditorTypeName]?.EditorType;
+            var e = type != null ? (BaseEdit)Activator.CreateInstance(type) : CreateEditorCore();
+            if (e.Properties.GetType().IsInstanceOfType(this)) e.Attach(this);
+            EnsureDefaults();
+            return e;
+        }
+        protected virtual BaseEdit CreateEditorCore() => new TextEdit();
+        internal virtual void EnsureDefaults() { }
         public virtual DevExpress.XtraEditors.ViewInfo.BaseEditViewInfo CreateViewInfo() => new DevExpress.XtraEditors.ViewInfo.BaseEditViewInfo(this);
         public virtual DevExpress.XtraEditors.Drawing.BaseEditPainter CreatePainter() => new DevExpress.XtraEditors.Drawing.BaseEditPainter();
-        public virtual string GetDisplayText(object editValue)
-        {
-            var e = new CustomDisplayTextEventArgs(editValue, GetDisplayTextCore(editValue));
-            if (!IsLockEvents) CustomDisplayText?.Invoke(OwnerEdit ?? (object)this, e);
-            return e.DisplayText;
-        }
+        public virtual string GetDisplayText(object editValue) => GetDisplayTextCore(editValue);
         public string GetDisplayText(FormatInfo format, object editValue) => GetDisplayText(editValue);
         protected virtual string GetDisplayTextCore(object editValue) => editValue == null || editValue is DBNull ? NullText : DisplayFormat.GetDisplayText(editValue);
 
         public event EventHandler EditValueChanged;
         public event ChangingEventHandler EditValueChanging;
-        public event CustomDisplayTextEventHandler CustomDisplayText;
-        public event ConvertEditValueEventHandler ParseEditValue;
-        public event ConvertEditValueEventHandler FormatEditValue;
         public event EventHandler Enter;
         public event EventHandler Leave;
         public event EventHandler Click;
@@ -76,6 +75,8 @@ namespace DevExpress.XtraEditors.Repository
         public event MouseEventHandler MouseDown;
         public event CancelEventHandler Validating;
         public event EventHandler Modified;
+        public event QueryProcessKeyEventHandler QueryProcessKey;
+        internal bool RaiseQueryProcessKey(object s, Keys keyData) { if (QueryProcessKey == null) return false; var e = new QueryProcessKeyEventArgs(keyData); QueryProcessKey(s, e); return e.IsNeededKey; }
         internal void RaiseEditValueChanged(object s) { if (!IsLockEvents) EditValueChanged?.Invoke(s, EventArgs.Empty); }
         internal void RaiseEditValueChanging(object s, ChangingEventArgs e) { if (!IsLockEvents) EditValueChanging?.Invoke(s, e); }
         internal void RaiseEnter(object s) => Enter?.Invoke(s, EventArgs.Empty);
@@ -89,9 +90,7 @@ namespace DevExpress.XtraEditors.Repository
         internal void RaiseMouseDown(object s, MouseEventArgs e) => MouseDown?.Invoke(s, e);
         internal void RaiseValidating(object s, CancelEventArgs e) => Validating?.Invoke(s, e);
         internal void RaiseModified(object s) => Modified?.Invoke(s, EventArgs.Empty);
-        internal object RaiseParse(object s, object v) { if (ParseEditValue == null) return v; var e = new ConvertEditValueEventArgs(v); ParseEditValue(s, e); return e.Value; }
     }
-    public enum ExportMode { Default, Value, DisplayText }
 
     public class RepositoryItemCollection : Collection<RepositoryItem>
     {
@@ -114,25 +113,28 @@ namespace DevExpress.XtraEditors.Repository
         int maxLength; char passwordChar;
         public int MaxLength { get => maxLength; set { maxLength = value; OwnerEdit?.OnPropertiesChanged(); } }
         public char PasswordChar { get => passwordChar; set { passwordChar = value; OwnerEdit?.OnPropertiesChanged(); } }
-        public bool UseSystemPasswordChar { get; set; }
-        public CharacterCasing CharacterCasing { get; set; }
-        public string NullValuePrompt { get; set; } = "";
-        public bool NullValuePromptShowForEmptyValue { get; set; }
-        public bool ValidateOnEnterKey { get; set; }
         public bool HideSelection { get; set; } = true;
-        public ContextMenuStrip ContextMenuStrip { get; set; }
-        public ContextMenu ContextMenu { get; set; }
         public HorzAlignment TextAlignment { get; set; }
+        public string NullValuePrompt { get; set; } = "";
+        public bool ValidateOnEnterKey { get; set; }
+        public ContextMenuStrip ContextMenuStrip { get; set; }
         public DefaultBoolean AllowNullInput { get; set; }
         public string EditMask { get => Mask.EditMask; set => Mask.EditMask = value; }
-        public override BaseEdit CreateEditor() => new TextEdit();
+        protected override BaseEdit CreateEditorCore() => new TextEdit();
         protected override string GetDisplayTextCore(object v) => v == null || v is DBNull ? NullText : DisplayFormat.GetDisplayText(v);
+    }
+
+    public class RepositoryItemPageNumberEdit : RepositoryItemTextEdit
+    {
+        public DevExpress.XtraEditors.PagerOrientation Orientation { get; set; }
     }
 
     public class RepositoryItemButtonEdit : RepositoryItemTextEdit
     {
         TextEditStyles style;
         public RepositoryItemButtonEdit() { Buttons.Changed += (s, e) => OwnerEdit?.OnPropertiesChanged(); }
+        internal override void EnsureDefaults() { if (!Buttons.Touched) foreach (var k in DefaultButtons) Buttons.Add(new EditorButton(k)); }
+        internal virtual ButtonPredefines[] DefaultButtons => new[] { ButtonPredefines.Ellipsis };
         public EditorButtonCollection Buttons { get; } = new EditorButtonCollection();
         public TextEditStyles TextEditStyle { get => style; set { style = value; OwnerEdit?.OnPropertiesChanged(); } }
         public BorderStyles ButtonsStyle { get; set; }
@@ -140,12 +142,12 @@ namespace DevExpress.XtraEditors.Repository
         public event ButtonPressedEventHandler ButtonPressed;
         internal void RaiseButtonClick(object s, ButtonPressedEventArgs e) => ButtonClick?.Invoke(s, e);
         internal void RaiseButtonPressed(object s, ButtonPressedEventArgs e) => ButtonPressed?.Invoke(s, e);
-        public override BaseEdit CreateEditor() => new ButtonEdit();
+        protected override BaseEdit CreateEditorCore() => new ButtonEdit();
     }
 
     public class RepositoryItemPopupBase : RepositoryItemButtonEdit
     {
-        public RepositoryItemPopupBase() { Buttons.Add(new EditorButton(ButtonPredefines.Combo)); }
+        internal override ButtonPredefines[] DefaultButtons => new[] { ButtonPredefines.Combo };
         public bool PopupSizeable { get; set; } = true;
         public bool ShowPopupShadow { get; set; } = true;
         public bool ShowPopupCloseButton { get; set; } = true;
@@ -160,12 +162,10 @@ namespace DevExpress.XtraEditors.Repository
         public event EventHandler Popup;
         public event CloseUpEventHandler CloseUp;
         public event ClosedEventHandler Closed;
-        public event CancelEventHandler QueryCloseUp;
         internal bool RaiseQueryPopUp(object s) { var e = new CancelEventArgs(); QueryPopUp?.Invoke(s, e); return !e.Cancel; }
         internal void RaisePopup(object s) => Popup?.Invoke(s, EventArgs.Empty);
         internal void RaiseCloseUp(object s, CloseUpEventArgs e) => CloseUp?.Invoke(s, e);
         internal void RaiseClosed(object s, ClosedEventArgs e) => Closed?.Invoke(s, e);
-        internal bool RaiseQueryCloseUp(object s) { var e = new CancelEventArgs(); QueryCloseUp?.Invoke(s, e); return !e.Cancel; }
     }
 
     public class RepositoryItemComboBox : RepositoryItemPopupBase
@@ -177,20 +177,17 @@ namespace DevExpress.XtraEditors.Repository
         public bool CaseSensitiveSearch { get; set; }
         public bool AutoComplete { get; set; } = true;
         public bool HotTrackItems { get; set; } = true;
-        public bool CycleOnDblClick { get; set; } = true;
-        public bool UseCtrlScroll { get; set; }
-        public DefaultBoolean AllowDropDownWhenReadOnly { get; set; }
         public event EventHandler SelectedIndexChanged;
         public event EventHandler SelectedValueChanged;
         internal void RaiseSelectedIndexChanged(object s) { if (!IsLockEvents) { SelectedIndexChanged?.Invoke(s, EventArgs.Empty); SelectedValueChanged?.Invoke(s, EventArgs.Empty); } }
-        public override BaseEdit CreateEditor() => new ComboBoxEdit();
+        protected override BaseEdit CreateEditorCore() => new ComboBoxEdit();
     }
 
     public class RepositoryItemMRUEdit : RepositoryItemComboBox
     {
         public bool AllowRemoveMRUItems { get; set; } = true;
         public int MaxItemCount { get; set; } = 10;
-        public override BaseEdit CreateEditor() => new MRUEdit();
+        protected override BaseEdit CreateEditorCore() => new MRUEdit();
     }
 
     public class RepositoryItemImageComboBox : RepositoryItemComboBox
@@ -200,7 +197,7 @@ namespace DevExpress.XtraEditors.Repository
         public object SmallImages { get; set; }
         public object LargeImages { get; set; }
         public HorzAlignment GlyphAlignment { get; set; }
-        public override BaseEdit CreateEditor() => new ImageComboBoxEdit();
+        protected override BaseEdit CreateEditorCore() => new ImageComboBoxEdit();
         protected override string GetDisplayTextCore(object v) => Items.GetItem(v)?.Description ?? base.GetDisplayTextCore(v);
     }
 
@@ -235,7 +232,6 @@ namespace DevExpress.XtraEditors.Repository
         public object GetDisplayValueByKeyValue(object key) { var r = GetDataSourceRowByKeyValue(key); return r == null ? null : ListHelper.Value(r, DisplayMember); }
         public object GetKeyValueByDisplayValue(object display) { var r = GetDataSourceRowByDisplayValue(display); return r == null ? null : ListHelper.Value(r, ValueMember); }
         public object GetDataSourceValue(string fieldName, int index) { var l = List; return l == null || index < 0 || index >= l.Count ? null : ListHelper.Value(l[index], fieldName); }
-        public object GetDataSourceRowByIndex(int index) { var l = List; return l == null || index < 0 || index >= l.Count ? null : l[index]; }
         protected override string GetDisplayTextCore(object v)
         {
             if (v == null || v is DBNull) return NullText;
@@ -252,49 +248,37 @@ namespace DevExpress.XtraEditors.Repository
         public bool ShowLines { get; set; } = true;
         public int DropDownRows { get; set; } = 7;
         public int SortColumnIndex { get; set; }
-        public int AutoSearchColumnIndex { get; set; }
         public bool HotTrackItems { get; set; } = true;
         public bool CaseSensitiveSearch { get; set; }
-        public bool ThrowExceptionOnInvalidLookUpEditValueType { get; set; }
-        public event EventHandler ListChanged;
         public void PopulateColumns()
         {
             Columns.Clear();
             var l = List; if (l == null) return;
             foreach (PropertyDescriptor p in ListHelper.Properties(DataSource, l)) Columns.Add(new LookUpColumnInfo(p.Name));
-            ListChanged?.Invoke(this, EventArgs.Empty);
         }
         public void ForceInitialize() { }
-        public override BaseEdit CreateEditor() => new LookUpEdit();
+        protected override BaseEdit CreateEditorCore() => new LookUpEdit();
     }
 
     public class RepositoryItemDateEdit : RepositoryItemPopupBase
     {
-        public RepositoryItemDateEdit() { CalendarTimeProperties.Buttons.Clear(); }
         public DateTime MinValue { get; set; } = DateTime.MinValue;
         public DateTime MaxValue { get; set; } = DateTime.MaxValue;
         public RepositoryItemTimeEdit CalendarTimeProperties { get; } = new RepositoryItemTimeEdit();
-        public DefaultBoolean CalendarTimeEditing { get; set; }
         public DefaultBoolean VistaDisplayMode { get; set; }
-        public bool ShowClear { get; set; } = true;
-        public bool ShowToday { get; set; } = true;
-        public DevExpress.XtraEditors.Repository.CalendarView CalendarView { get; set; }
-        public override BaseEdit CreateEditor() => new DateEdit();
-        protected override string GetDisplayTextCore(object v) => v is DateTime d ? (DisplayFormat.FormatString.Length > 0 ? DisplayFormat.GetDisplayText(d) : d.ToShortDateString()) : base.GetDisplayTextCore(v);
+        protected override BaseEdit CreateEditorCore() => new DateEdit();
+        protected override string GetDisplayTextCore(object v) => v is DateTime d ? (DisplayFormat.FormatString.Length > 0 ? DisplayFormat.GetDisplayText(d) : Mask.EditMask.Length > 0 ? d.ToString(Mask.EditMask) : d.ToShortDateString()) : base.GetDisplayTextCore(v);
     }
-    public enum CalendarView { Default, Classic, Vista, TouchUI, Fluent }
 
     public class RepositoryItemBaseSpinEdit : RepositoryItemButtonEdit
     {
-        public RepositoryItemBaseSpinEdit() { Buttons.Add(new EditorButton(ButtonPredefines.SpinUp)); Buttons.Add(new EditorButton(ButtonPredefines.SpinDown)); }
+        internal override ButtonPredefines[] DefaultButtons => new[] { ButtonPredefines.SpinUp, ButtonPredefines.SpinDown };
     }
 
     public class RepositoryItemTimeEdit : RepositoryItemBaseSpinEdit
     {
-        public TimeEditStyle TimeEditStyle { get; set; }
-        public override BaseEdit CreateEditor() => new TimeEdit();
+        protected override BaseEdit CreateEditorCore() => new TimeEdit();
     }
-    public enum TimeEditStyle { SpinButtons, TouchUI }
 
     public class RepositoryItemSpinEdit : RepositoryItemBaseSpinEdit
     {
@@ -302,31 +286,21 @@ namespace DevExpress.XtraEditors.Repository
         public decimal MaxValue { get; set; }
         public bool IsFloatValue { get; set; } = true;
         public decimal Increment { get; set; } = 1;
-        public SpinStyles SpinStyle { get; set; }
-        public override BaseEdit CreateEditor() => new SpinEdit();
+        protected override BaseEdit CreateEditorCore() => new SpinEdit();
     }
-    public enum SpinStyles { Vertical, Horizontal }
 
     public class RepositoryItemMemoEdit : RepositoryItemTextEdit
     {
         public ScrollBars ScrollBars { get; set; } = ScrollBars.Vertical;
         public bool WordWrap { get; set; } = true;
-        public bool AcceptsReturn { get; set; } = true;
-        public bool AcceptsTab { get; set; }
         public int LinesCount { get; set; }
-        public override BaseEdit CreateEditor() => new MemoEdit();
-    }
-    public class RepositoryItemMemoExEdit : RepositoryItemPopupBase
-    {
-        public ScrollBars ScrollBars { get; set; } = ScrollBars.Vertical;
-        public bool WordWrap { get; set; } = true;
-        public bool ShowIcon { get; set; } = true;
+        protected override BaseEdit CreateEditorCore() => new MemoEdit();
     }
 
     public class RepositoryItemCheckEdit : RepositoryItem
     {
         string caption = "";
-        public string Caption { get => caption; set { caption = value; OwnerEdit?.OnPropertiesChanged(); } }
+        public string Caption { get => caption; set { caption = value ?? ""; OwnerEdit?.OnPropertiesChanged(); } }
         public object ValueChecked { get; set; } = true;
         public object ValueUnchecked { get; set; } = false;
         public object ValueGrayed { get; set; }
@@ -336,40 +310,24 @@ namespace DevExpress.XtraEditors.Repository
         public HorzAlignment GlyphAlignment { get; set; }
         public VertAlignment GlyphVAlignment { get; set; }
         public Image PictureChecked { get; set; }
-        public Image PictureUnchecked { get; set; }
-        public Image PictureGrayed { get; set; }
         public CheckEditImageOptions ImageOptions { get; } = new CheckEditImageOptions();
         public object Images { get; set; }
         public int ImageIndexChecked { get; set; } = -1;
-        public int ImageIndexUnchecked { get; set; } = -1;
-        public int ImageIndexGrayed { get; set; } = -1;
         public override DevExpress.XtraEditors.ViewInfo.BaseEditViewInfo CreateViewInfo() => new DevExpress.XtraEditors.ViewInfo.CheckEditViewInfo(this);
         public override DevExpress.XtraEditors.Drawing.BaseEditPainter CreatePainter() => new DevExpress.XtraEditors.Drawing.CheckEditPainter();
-        public bool FullFocusRect { get; set; }
-        public int RadioGroupIndex { get; set; } = -1;
         public event EventHandler CheckedChanged;
         public event EventHandler CheckStateChanged;
-        public event QueryCheckStateByValueEventHandler QueryCheckStateByValue;
         internal void RaiseCheckedChanged(object s) { if (!IsLockEvents) { CheckedChanged?.Invoke(s, EventArgs.Empty); CheckStateChanged?.Invoke(s, EventArgs.Empty); } }
-        public override BaseEdit CreateEditor() => new CheckEdit();
+        protected override BaseEdit CreateEditorCore() => new CheckEdit();
         internal CheckState StateOf(object v)
         {
-            if (QueryCheckStateByValue != null) { var e = new QueryCheckStateByValueEventArgs(v); QueryCheckStateByValue(OwnerEdit, e); if (e.Handled) return e.CheckState; }
             if (ListHelper.Same(v, ValueChecked) || (v is bool b && b)) return CheckState.Checked;
             if (ListHelper.Same(v, ValueUnchecked) || v is bool) return CheckState.Unchecked;
             return AllowGrayed ? CheckState.Indeterminate : CheckState.Unchecked;
         }
         protected override string GetDisplayTextCore(object v) => StateOf(v) == CheckState.Checked ? "Checked" : "Unchecked";
     }
-    public class CheckEditImageOptions { public Image ImageChecked { get; set; } public Image ImageUnchecked { get; set; } public Image ImageGrayed { get; set; } }
-    public class QueryCheckStateByValueEventArgs : EventArgs
-    {
-        public QueryCheckStateByValueEventArgs(object value) { Value = value; }
-        public object Value { get; }
-        public CheckState CheckState { get; set; }
-        public bool Handled { get; set; }
-    }
-    public delegate void QueryCheckStateByValueEventHandler(object sender, QueryCheckStateByValueEventArgs e);
+    public class CheckEditImageOptions { public Image ImageChecked { get; set; } }
 
     public class RepositoryItemRadioGroup : RepositoryItem
     {
@@ -378,17 +336,13 @@ namespace DevExpress.XtraEditors.Repository
         int columns;
         public int Columns { get => columns; set { columns = value; OwnerEdit?.OnPropertiesChanged(); } }
         public bool EnableFocusRect { get; set; }
-        public ItemHorzAlignment ItemHorzAlignment { get; set; }
-        public RadioGroupItemsLayout ItemsLayout { get; set; }
-        public GlyphAlignment GlyphAlignment { get; set; }
+        public int ColumnIndent { get; set; }
+        public Padding Padding { get; set; }
         public event EventHandler SelectedIndexChanged;
         internal void RaiseSelectedIndexChanged(object s) { if (!IsLockEvents) SelectedIndexChanged?.Invoke(s, EventArgs.Empty); }
-        public override BaseEdit CreateEditor() => new RadioGroup();
+        protected override BaseEdit CreateEditorCore() => new RadioGroup();
         protected override string GetDisplayTextCore(object v) { var i = Items.GetItemIndexByValue(v); return i < 0 ? "" : Items[i].Description; }
     }
-    public enum ItemHorzAlignment { Default, Near, Center, Far }
-    public enum RadioGroupItemsLayout { Default, Column, Flow }
-    public enum GlyphAlignment { Default, Near, Center, Far }
 
     public class RepositoryItemPictureEdit : RepositoryItem
     {
@@ -397,41 +351,32 @@ namespace DevExpress.XtraEditors.Repository
         public CameraMenuItemVisibility ShowCameraMenuItem { get; set; }
         public bool ShowZoomSubMenu { get; set; }
         public float ZoomAccelerationFactor { get; set; } = 1;
-        public ContentAlignment PictureAlignment { get; set; } = ContentAlignment.MiddleCenter;
-        public PictureStoreMode PictureStoreMode { get; set; }
-        public bool ShowScrollBars { get; set; }
-        public bool AllowScrollViaMouseDrag { get; set; }
-        public int ZoomPercent { get; set; } = 100;
-        public DefaultBoolean AllowZoom { get; set; }
+        public int CustomHeight { get; set; }
         public Padding Padding { get; set; }
         public ContextMenuStrip ContextMenuStrip { get; set; }
-        public override BaseEdit CreateEditor() => new PictureEdit();
+        protected override BaseEdit CreateEditorCore() => new PictureEdit();
         protected override string GetDisplayTextCore(object v) => "";
     }
-    public enum PictureStoreMode { Default, Image, ByteArray }
 
     public class RepositoryItemHyperLinkEdit : RepositoryItemButtonEdit
     {
+        internal override ButtonPredefines[] DefaultButtons => new ButtonPredefines[0];
         public string Caption { get; set; } = "";
         public KeyShortcut StartKey { get; set; }
-        public bool SingleClick { get; set; }
-        public Color LinkColor { get; set; } = Color.Blue;
+        public HorzAlignment ImageAlignment { get; set; }
         public Image Image { get; set; }
         public event OpenLinkEventHandler OpenLink;
         internal bool RaiseOpenLink(object s, OpenLinkEventArgs e) { OpenLink?.Invoke(s, e); return e.Handled; }
-        public override BaseEdit CreateEditor() => new HyperLinkEdit();
+        protected override BaseEdit CreateEditorCore() => new HyperLinkEdit();
         protected override string GetDisplayTextCore(object v) => Caption.Length > 0 ? Caption : base.GetDisplayTextCore(v);
     }
 
     public class RepositoryItemPopupContainerEdit : RepositoryItemPopupBase
     {
         public PopupContainerControl PopupControl { get; set; }
-        public bool CloseOnOuterMouseClick { get; set; } = true;
         public event QueryResultValueEventHandler QueryResultValue;
-        public event QueryDisplayTextEventHandler QueryDisplayText;
         internal object RaiseQueryResultValue(object s, object v) { if (QueryResultValue == null) return v; var e = new QueryResultValueEventArgs { Value = v }; QueryResultValue(s, e); return e.Value; }
-        internal string RaiseQueryDisplayText(object s, object v, string t) { if (QueryDisplayText == null) return t; var e = new QueryDisplayTextEventArgs(v, t); QueryDisplayText(s, e); return e.DisplayText; }
-        public override BaseEdit CreateEditor() => new PopupContainerEdit();
+        protected override BaseEdit CreateEditorCore() => new PopupContainerEdit();
     }
     public class RepositoryItemCheckedComboBoxEdit : RepositoryItemPopupContainerEdit
     {
@@ -454,7 +399,7 @@ namespace DevExpress.XtraEditors.Repository
         }
         public event ItemCheckEventHandler ItemCheck;
         internal void RaiseItemCheck(object s, ItemCheckEventArgs e) => ItemCheck?.Invoke(s, e);
-        public override BaseEdit CreateEditor() => new CheckedComboBoxEdit();
+        protected override BaseEdit CreateEditorCore() => new CheckedComboBoxEdit();
         public string GetCheckedItems() { var l = new System.Collections.Generic.List<string>(); foreach (var i in Items) if (i.CheckState == CheckState.Checked) l.Add(Convert.ToString(i.Value)); return string.Join(SeparatorChar + " ", l); }
         protected override string GetDisplayTextCore(object v)
         {
@@ -470,37 +415,28 @@ namespace DevExpress.XtraEditors.Repository
         public bool ShowSystemColors { get; set; } = true;
         public bool ShowCustomColors { get; set; } = true;
         public bool ShowWebSafeColors { get; set; }
-        public bool StoreColorAsInteger { get; set; }
+        public Color NullColor { get; set; }
         public ColorDialogOptions ColorDialogOptions { get; } = new ColorDialogOptions();
-        public override BaseEdit CreateEditor() => new ColorEdit();
+        protected override BaseEdit CreateEditorCore() => new ColorEdit();
         protected override string GetDisplayTextCore(object v) => v is Color c ? c.Name : base.GetDisplayTextCore(v);
     }
-    public class ColorDialogOptions { public bool ShowMakeWebSafeButton { get; set; } public bool AllowTransparency { get; set; } = true; public bool ShowArrows { get; set; } }
+    public class RepositoryItemFontEdit : RepositoryItemComboBox { }
+    public class ColorDialogOptions { public bool ShowMakeWebSafeButton { get; set; } public bool AllowTransparency { get; set; } = true; }
     public class RepositoryItemColorPickEdit : RepositoryItemColorEdit { }
-    public class RepositoryItemFontEdit : RepositoryItemComboBox { public bool ShowOnlyRegularStyleFonts { get; set; } }
 
     public class RepositoryItemTrackBar : RepositoryItem
     {
         public int Minimum { get; set; }
         public int Maximum { get; set; } = 10;
-        public int SmallChange { get; set; } = 1;
-        public int LargeChange { get; set; } = 5;
-        public int TickFrequency { get; set; } = 1;
-        public TickStyle TickStyle { get; set; } = TickStyle.BottomRight;
         public Orientation Orientation { get; set; }
-        public bool ShowValueToolTip { get; set; }
         public event EventHandler ValueChanged;
-        public event EventHandler Scroll;
         internal void RaiseValueChanged(object s) => ValueChanged?.Invoke(s, EventArgs.Empty);
-        internal void RaiseScroll(object s) => Scroll?.Invoke(s, EventArgs.Empty);
-        public override BaseEdit CreateEditor() => new TrackBarControl();
+        protected override BaseEdit CreateEditorCore() => new TrackBarControl();
     }
     public class RepositoryItemZoomTrackBar : RepositoryItemTrackBar
     {
         public int Middle { get; set; } = 5;
-        public bool AllowUseMiddleValue { get; set; }
-        public int SnapToMiddle { get; set; }
-        public override BaseEdit CreateEditor() => new ZoomTrackBarControl();
+        protected override BaseEdit CreateEditorCore() => new ZoomTrackBarControl();
     }
 
     public class RepositoryItemProgressBar : RepositoryItem
@@ -509,12 +445,8 @@ namespace DevExpress.XtraEditors.Repository
         public int Maximum { get; set; } = 100;
         public int Step { get; set; } = 10;
         public bool ShowTitle { get; set; }
-        public bool PercentView { get; set; } = true;
-        public ProgressViewStyle ProgressViewStyle { get; set; }
-        public override BaseEdit CreateEditor() => new ProgressBarControl();
+        protected override BaseEdit CreateEditorCore() => new ProgressBarControl();
     }
-    public enum ProgressViewStyle { Broken, Solid }
-    public class RepositoryItemMarqueeProgressBar : RepositoryItemProgressBar { public int MarqueeAnimationSpeed { get; set; } = 100; }
 
     public class RepositoryItemTokenEdit : RepositoryItemTextEdit
     {
@@ -523,10 +455,7 @@ namespace DevExpress.XtraEditors.Repository
         public TokenEditMode EditMode { get; set; }
         public TokenEditAutoHeightMode AutoHeightMode { get; set; }
         public bool ShowTokenGlyph { get; set; }
-        public int MaxExpandLines { get; set; } = 3;
-        public int MinRowCount { get; set; } = 1;
-        public TokenEditValueType EditValueType { get; set; }
-        public PopupFilterMode PopupFilterMode { get; set; }
+        public bool ShowDropDown { get; set; } = true;
         public event TokenEditTokenClickEventHandler TokenClick;
         public event TokenEditTokenClickEventHandler TokenDoubleClick;
         public event TokenEditTokenRemovedEventHandler TokenRemoved;
@@ -535,6 +464,6 @@ namespace DevExpress.XtraEditors.Repository
         internal void RaiseTokenDoubleClick(object s, TokenEditTokenClickEventArgs e) => TokenDoubleClick?.Invoke(s, e);
         internal void RaiseTokenRemoved(object s, TokenEditTokenRemovedEventArgs e) => TokenRemoved?.Invoke(s, e);
         internal bool RaiseValidateToken(object s, string text) { if (ValidateToken == null) return true; var e = new TokenEditValidateTokenEventArgs(text); ValidateToken(s, e); return e.IsValid; }
-        public override BaseEdit CreateEditor() => new TokenEdit();
+        protected override BaseEdit CreateEditorCore() => new TokenEdit();
     }
 }

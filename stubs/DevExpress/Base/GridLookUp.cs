@@ -1,0 +1,74 @@
+// Stand-in for DevExpress's WinForms library: GridLookUpEdit, a lookup editor whose popup shows a grid view.
+using System;
+using System.Drawing;
+using System.Windows.Forms;
+using DevExpress.XtraEditors.Controls;
+using DevExpress.XtraEditors.Repository;
+using DevExpress.XtraGrid;
+using DevExpress.XtraGrid.Views.Base;
+using DevExpress.XtraGrid.Views.Grid;
+
+namespace DevExpress.XtraEditors.Repository
+{
+    public enum GridLookUpSearchMode { None, AutoComplete, AutoFilter, AutoSearch }
+
+    public class RepositoryItemGridLookUpEditBase : RepositoryItemLookUpEditBase
+    {
+        ColumnView view;
+        protected virtual ColumnView CreateViewInstance() => new GridView();
+        protected internal virtual GridControl CreateGrid() => new GridControl();
+        protected ColumnView ViewCore { get => view ?? (view = CreateViewInstance()); set => view = value; }
+        public ColumnView PopupView { get => ViewCore; set => ViewCore = value; }
+        public void PopulateViewColumns() => ViewCore.PopulateColumns(DataSource);
+    }
+
+    public class RepositoryItemGridLookUpEdit : RepositoryItemGridLookUpEditBase
+    {
+        public GridView View { get => ViewCore as GridView; set => ViewCore = value; }
+        public new GridLookUpSearchMode SearchMode { get; set; }
+        public bool AutoComplete { get; set; } = true;
+        public bool ShowFooter { get; set; } = true;
+        protected override BaseEdit CreateEditorCore() => new GridLookUpEdit();
+    }
+}
+
+namespace DevExpress.XtraEditors.Popup
+{
+    public class PopupGridLookUpEditForm : PopupBaseForm { public PopupGridLookUpEditForm(PopupBaseEdit ownerEdit) : base(ownerEdit) { } }
+}
+
+namespace DevExpress.XtraEditors
+{
+    public class GridLookUpEditBase : LookUpEditBase
+    {
+        GridControl grid;
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemGridLookUpEdit();
+        public new RepositoryItemGridLookUpEditBase Properties => (RepositoryItemGridLookUpEditBase)base.Properties;
+        protected override Popup.PopupBaseForm CreatePopupForm() => new Popup.PopupGridLookUpEditForm(this);
+        protected override Control CreatePopupContent()
+        {
+            var p = Properties;
+            grid = p.CreateGrid();
+            grid.Size = new Size(Math.Max(Width, Math.Max(p.PopupWidth, p.PopupFormSize.Width > 0 ? p.PopupFormSize.Width : 300)), p.PopupFormSize.Height > 0 ? p.PopupFormSize.Height : 200);
+            if (p.PopupView.Columns.Count == 0) p.PopulateViewColumns();
+            grid.MainView = p.PopupView;
+            grid.DataSource = p.DataSource;
+            var i = ItemIndex;
+            if (i >= 0) p.PopupView.FocusedRowHandle = i;
+            p.PopupView.Click += (s, e) => ClosePopup();
+            grid.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) ClosePopup(); };
+            return grid;
+        }
+        protected internal override object PopupResult()
+        {
+            var row = Properties.PopupView.GetRow(Properties.PopupView.FocusedRowHandle);
+            return row == null ? EditValue : ListHelper.Value(row, Properties.ValueMember);
+        }
+    }
+
+    public class GridLookUpEdit : GridLookUpEditBase
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemGridLookUpEdit();
+        public new RepositoryItemGridLookUpEdit Properties => (RepositoryItemGridLookUpEdit)base.Properties;
+    }
+}

@@ -1,0 +1,150 @@
+// Stand-in for DevExpress's WinForms library: GridControl (a DataGridView showing the rows of its main view), levels, view registration.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Drawing;
+using System.Windows.Forms;
+using DevExpress.XtraGrid.Views.Base;
+using DevExpress.XtraGrid.Views.Grid;
+using DevExpress.XtraEditors.Repository;
+
+namespace DevExpress.XtraGrid
+{
+    public enum ColumnSortMode { Default, Value, DisplayText, Custom }
+
+    public class GridControl : UserControl, ISupportInitialize
+    {
+        public const int InvalidRowHandle = -2147483648;
+        internal readonly DataGridView Dgv;
+        object dataSource; string dataMember = "";
+        BaseView mainView; int lockCount;
+        public GridControl()
+        {
+            Dgv = new GridDataGridView { Dock = DockStyle.Fill, AutoGenerateColumns = false, AllowUserToAddRows = false, AllowUserToDeleteRows = false,
+                SelectionMode = DataGridViewSelectionMode.FullRowSelect, MultiSelect = false, BackgroundColor = SystemColors.Window,
+                RowHeadersWidth = 24, AllowUserToResizeRows = false };
+            Controls.Add(Dgv);
+            Dgv.KeyDown += (s, e) => ProcessGridKey?.Invoke(this, e);
+            ViewCollection = new ViewRepositoryCollection(this);
+            LevelTree = new GridLevelNode { Grid = this };
+        }
+        public object DataSource { get => dataSource; set { dataSource = value; Rebind(); } }
+        public string DataMember { get => dataMember; set { dataMember = value ?? ""; Rebind(); } }
+        public BaseView MainView
+        {
+            get { if (mainView == null && lockCount == 0) MainView = CreateDefaultView(); return mainView; }
+            set { if (mainView != null) mainView.Detach(); mainView = value; if (value != null) { value.GridControl = this; if (!ViewCollection.Contains(value)) ViewCollection.Add(value); } Rebind(); }
+        }
+        internal BaseView MainViewCore => mainView;
+        public BaseView DefaultView => MainView;
+        public BaseView FocusedView { get => MainView; set { } }
+        public ViewRepositoryCollection ViewCollection { get; }
+        public ViewRepositoryCollection Views => ViewCollection;
+        public GridLevelNode LevelTree { get; }
+        public RepositoryItemCollection RepositoryItems { get; } = new RepositoryItemCollection();
+        public GridControlNavigator EmbeddedNavigator { get; } = new GridControlNavigator();
+        public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new DevExpress.LookAndFeel.UserLookAndFeel();
+        public DevExpress.Utils.Menu.IDXMenuManager MenuManager { get; set; }
+        public DevExpress.Utils.ToolTipController ToolTipController { get; set; }
+        public new DevExpress.XtraEditors.Controls.BorderStyles BorderStyle { get; set; }
+        public bool IsFocused => ContainsFocus;
+        public event KeyEventHandler ProcessGridKey;
+        public void BeginInit() => lockCount++;
+        public void EndInit() { if (--lockCount <= 0) { lockCount = 0; Rebind(); } }
+        public void BeginUpdate() => lockCount++;
+        public void EndUpdate() => EndInit();
+        public void ForceInitialize() { if (mainView == null) { var v = MainView; } Rebind(); }
+        protected virtual void RegisterAvailableViewsCore(Registrator.InfoCollection collection)
+        {
+            collection.Add(new Registrator.GridInfoRegistrator());
+        }
+        protected virtual BaseView CreateDefaultView() => CreateView("GridView");
+        public BaseView CreateView(string viewName)
+        {
+            var c = new Registrator.InfoCollection(); RegisterAvailableViewsCore(c);
+            foreach (Registrator.BaseInfoRegistrator r in c) if (r.ViewName == viewName) return r.CreateView(this);
+            return new GridView(this);
+        }
+        public BaseView GetViewAt(Point pt) => MainView;
+        public void ShowPrintPreview() { }
+        public void Print() { }
+        public void ExportToXls(string path) => MainView.ExportToXls(path);
+        public void ExportToXlsx(string path) => MainView.ExportToXlsx(path);
+        public void ExportToPdf(string path) => MainView.ExportToPdf(path);
+        public void ExportToCsv(string path) => MainView.ExportToCsv(path);
+        public void ExportToText(string path) => MainView.ExportToText(path);
+
+        internal bool Binding;
+        internal void Rebind()
+        {
+            if (lockCount > 0 || mainView == null) return;
+            mainView.Bind(ListBindingHelper.GetList(dataSource, dataMember) as IList);
+        }
+        protected override void OnVisibleChanged(EventArgs e) { base.OnVisibleChanged(e); if (Visible && lockCount == 0 && mainView is ColumnView cv && mainView.hooked) cv.ApplyOptions(Dgv); }
+        protected override void Dispose(bool disposing) { if (disposing) Dgv.Dispose(); base.Dispose(disposing); }
+    }
+
+    class GridDataGridView : DataGridView
+    {
+        public GridDataGridView() { DoubleBuffered = true; }
+        protected override void OnDataError(bool displayErrorDialogIfNoHandler, DataGridViewDataErrorEventArgs e) { e.ThrowException = false; }
+    }
+
+    public class GridControlNavigator
+    {
+        public Padding Margin { get; set; }
+    }
+
+    public class ViewRepositoryCollection : CollectionBase
+    {
+        readonly GridControl grid;
+        internal ViewRepositoryCollection(GridControl g) { grid = g; }
+        public BaseView this[int i] => (BaseView)List[i];
+        public int Add(BaseView v) { v.GridControl = grid; return List.Add(v); }
+        public void AddRange(BaseView[] views) { foreach (var v in views) Add(v); }
+        public bool Contains(BaseView v) => List.Contains(v);
+        public void Remove(BaseView v) => List.Remove(v);
+    }
+
+    public class GridLevelNode
+    {
+        internal GridControl Grid;
+        public GridLevelNode() { Nodes = new GridLevelNodeCollection(this); }
+        public string RelationName { get; set; }
+        public BaseView LevelTemplate { get; set; }
+        public GridLevelNodeCollection Nodes { get; }
+        public GridLevelNode Parent { get; internal set; }
+        public bool HasChildren => Nodes.Count > 0;
+    }
+    public class GridLevelNodeCollection : CollectionBase
+    {
+        readonly GridLevelNode owner;
+        internal GridLevelNodeCollection(GridLevelNode o) { owner = o; }
+        public GridLevelNode this[int i] => (GridLevelNode)List[i];
+        public GridLevelNode this[string relation] { get { foreach (GridLevelNode n in List) if (n.RelationName == relation) return n; return null; } }
+        public int Add(GridLevelNode n) { n.Parent = owner; return List.Add(n); }
+        public GridLevelNode Add(string relationName, BaseView template) { var n = new GridLevelNode { RelationName = relationName, LevelTemplate = template }; Add(n); return n; }
+        public void AddRange(GridLevelNode[] nodes) { foreach (var n in nodes) Add(n); }
+    }
+}
+
+namespace DevExpress.XtraGrid.Registrator
+{
+    public abstract class BaseInfoRegistrator
+    {
+        public abstract string ViewName { get; }
+        public abstract BaseView CreateView(GridControl grid);
+        public virtual BaseViewPainter CreatePainter(BaseView view) => new BaseViewPainter(view);
+    }
+    public class GridInfoRegistrator : BaseInfoRegistrator
+    {
+        public override string ViewName => "GridView";
+        public override BaseView CreateView(GridControl grid) => new GridView(grid);
+        public override BaseViewPainter CreatePainter(BaseView view) => new Views.Grid.Drawing.GridPainter(view as GridView);
+    }
+    public class InfoCollection : CollectionBase
+    {
+        public int Add(BaseInfoRegistrator r) => List.Add(r);
+    }
+}

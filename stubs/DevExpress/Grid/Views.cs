@@ -1,0 +1,379 @@
+// Stand-in for DevExpress's WinForms library: BaseView and ColumnView (rows, columns, focus, selection, in-place editors and events over the grid's DataGridView).
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Data;
+using System.Drawing;
+using System.Linq;
+using System.Windows.Forms;
+using DevExpress.Utils;
+using DevExpress.XtraGrid.Columns;
+using DevExpress.XtraEditors.Repository;
+
+namespace DevExpress.XtraGrid.Views.Base
+{
+    public enum ShowFilterPanelMode { Default, ShowAlways, Never }
+    public enum ScrollVisibility { Never, Always, Auto }
+    public enum GridAnimationType { Default, NeverAnimate, AnimateAllContent, AnimateFocusedItem }
+
+    public class BaseViewPainter
+    {
+        public BaseViewPainter(BaseView view) { View = view; }
+        public BaseView View { get; }
+    }
+
+    public abstract class BaseView : Component, ISupportInitialize
+    {
+        GridControl grid;
+        public GridControl GridControl { get => grid; set => grid = value; }
+        public string Name { get; set; } = "";
+        public object Tag { get; set; }
+        public string ViewCaption { get; set; }
+        public BaseView ParentView => null;
+        public int SourceRowHandle => GridControl.InvalidRowHandle;
+        public void BeginInit() { }
+        public void EndInit() { }
+        public virtual void BeginUpdate() => grid?.BeginUpdate();
+        public virtual void EndUpdate() => grid?.EndUpdate();
+        public void Invalidate() => grid?.Dgv.Invalidate();
+        public void Focus() => grid?.Dgv.Focus();
+        public virtual Base.ViewInfo.BaseViewInfo GetViewInfo() => new Base.ViewInfo.BaseViewInfo(this);
+        public DevExpress.XtraEditors.Controls.BorderStyles BorderStyle { get; set; }
+        public string PaintStyleName { get; set; } = "";
+        public object SourceRow => null;
+        public Rectangle ViewRect => grid?.ClientRectangle ?? Rectangle.Empty;
+        public void InvalidateRect(Rectangle r) => grid?.Dgv.Invalidate(r);
+        public void ZoomView() { }
+        public void SaveLayoutToStream(System.IO.Stream stream)
+        {
+            var w = new System.IO.StreamWriter(stream);
+            if (this is ColumnView cv) foreach (GridColumn c in cv.Columns) w.WriteLine(c.FieldName + "\t" + c.VisibleIndex + "\t" + c.Width);
+            w.Flush();
+        }
+        public void RestoreLayoutFromStream(System.IO.Stream stream)
+        {
+            var r = new System.IO.StreamReader(stream); string l;
+            while ((l = r.ReadLine()) != null)
+            {
+                var p = l.Split('\t'); var c = (this as ColumnView)?.Columns.ColumnByFieldName(p[0]);
+                if (c != null && p.Length == 3) { c.VisibleIndex = int.Parse(p[1]); c.Width = int.Parse(p[2]); }
+            }
+        }
+        public event EventHandler Click, DoubleClick, GotFocus, LostFocus, DataSourceChanged, Layout;
+        public event MouseEventHandler MouseDown, MouseUp, MouseMove;
+        public event KeyEventHandler KeyDown, KeyUp;
+        public event KeyPressEventHandler KeyPress;
+        internal void OnClick(EventArgs e) => Click?.Invoke(this, e);
+        internal void OnDoubleClick(EventArgs e) => DoubleClick?.Invoke(this, e);
+        internal virtual void Bind(IList list, bool populate = true) { }
+        internal virtual void Detach() { }
+        internal bool hooked;
+        internal void Hook(DataGridView d)
+        {
+            if (hooked) return; hooked = true;
+            d.Click += (s, e) => { if (grid?.MainView == this) Click?.Invoke(this, e); };
+            d.DoubleClick += (s, e) => { if (grid?.MainView == this) DoubleClick?.Invoke(this, e); };
+            d.GotFocus += (s, e) => { if (grid?.MainView == this) GotFocus?.Invoke(this, e); };
+            d.LostFocus += (s, e) => { if (grid?.MainView == this) LostFocus?.Invoke(this, e); };
+            d.MouseDown += (s, e) => { if (grid?.MainView == this) MouseDown?.Invoke(this, e); };
+            d.MouseUp += (s, e) => { if (grid?.MainView == this) MouseUp?.Invoke(this, e); };
+            d.MouseMove += (s, e) => { if (grid?.MainView == this) MouseMove?.Invoke(this, e); };
+            d.KeyDown += (s, e) => { if (grid?.MainView == this) KeyDown?.Invoke(this, e); };
+            d.KeyUp += (s, e) => { if (grid?.MainView == this) KeyUp?.Invoke(this, e); };
+            d.KeyPress += (s, e) => { if (grid?.MainView == this) KeyPress?.Invoke(this, e); };
+            HookMore(d);
+        }
+        internal virtual void HookMore(DataGridView d) { }
+        internal void RaiseDataSourceChanged() => DataSourceChanged?.Invoke(this, EventArgs.Empty);
+        public virtual void ExportToXls(string path) => ExportToText(path);
+        public virtual void ExportToXlsx(string path) => ExportToText(path);
+        public virtual void ExportToPdf(string path) => ExportToText(path);
+        public virtual void ExportToCsv(string path) => ExportToText(path);
+        public virtual void ExportToText(string path) => System.IO.File.WriteAllText(path, "");
+        public void ShowPrintPreview() { }
+        public void Print() { }
+    }
+
+    public abstract class ColumnView : BaseView
+    {
+        protected IList list;
+        int lastFocused = GridControl.InvalidRowHandle; GridColumn lastFocusedColumn;
+        protected ColumnView() { Columns = new GridColumnCollection(this); }
+        public GridColumnCollection Columns { get; }
+        public AppearanceObject PaintAppearance { get; } = new AppearanceObject();
+        public string ActiveFilterString { get; set; } = "";
+        public bool ActiveFilterEnabled { get; set; } = true;
+        internal string FindFilterText { get; set; } = "";
+        public virtual object DataSource => list;
+        public bool IsEditing => editor != null || (Dgv?.IsCurrentCellInEditMode ?? false);
+        public DevExpress.XtraEditors.BaseEdit ActiveEditor => editor;
+        DevExpress.XtraEditors.BaseEdit editor; int editRow; GridColumn editCol;
+        internal virtual RepositoryItem EditorFor(int h, GridColumn c, bool forEditing) => c?.ColumnEdit;
+        void ShowInplace(int h, GridColumn col, RepositoryItem item)
+        {
+            var d = Dgv; CloseInplace(true);
+            var ed = item.CreateEditor(); editor = ed; editRow = h; editCol = col;
+            ed.Bounds = d.GetCellDisplayRectangle(col.DgvColumn.Index, h, false);
+            ed.EditValue = GetRowCellValue(h, col);
+            ed.KeyDown += (s, e) =>
+            {
+                if (e.KeyCode == Keys.Escape) { CloseInplace(false); d.Focus(); e.Handled = true; }
+                else if (e.KeyCode == Keys.Enter || e.KeyCode == Keys.Tab) { CloseInplace(true); d.Focus(); e.Handled = true; }
+            };
+            d.Controls.Add(ed); ed.Focus();
+        }
+        internal void CloseInplace(bool post)
+        {
+            var ed = editor; if (ed == null) return;
+            editor = null;
+            if (post && !Equals(ed.EditValue, GetRowCellValue(editRow, editCol))) SetRowCellValue(editRow, editCol, ed.EditValue);
+            ed.Parent?.Controls.Remove(ed); ed.Dispose();
+        }
+        internal DataGridView Dgv => GridControl?.Dgv;
+        bool IsMain => GridControl != null && GridControl.MainViewCore == this;
+        public GridColumn FocusedColumn
+        {
+            get { var c = Dgv?.CurrentCell; return c == null || !IsMain ? lastFocusedColumn : Columns.ForDgv(Dgv.Columns[c.ColumnIndex]); }
+            set { lastFocusedColumn = value; var d = Dgv; int h = FocusedRowHandle; if (IsMain && value?.DgvColumn != null && h >= 0 && value.DgvColumn.Visible) d.CurrentCell = d.Rows[h].Cells[value.DgvColumn.Index]; }
+        }
+        public int RowCount => IsMain ? Dgv.Rows.Count : list?.Count ?? 0;
+        public int DataRowCount => RowCount;
+        public virtual int FocusedRowHandle
+        {
+            get { if (!IsMain) return list != null && list.Count > 0 ? Math.Max(0, lastFocused) : GridControl.InvalidRowHandle; return Dgv.CurrentCell?.RowIndex ?? (lastFocused >= 0 && lastFocused < Dgv.Rows.Count ? lastFocused : GridControl.InvalidRowHandle); }
+            set
+            {
+                if (!IsMain) { lastFocused = value; return; }
+                var d = Dgv;
+                if (value >= d.Rows.Count) return;
+                if (value < 0) { try { d.CurrentCell = null; } catch (InvalidOperationException) { } var p = lastFocused; lastFocused = GridControl.InvalidRowHandle; if (p != lastFocused) FocusedRowChanged?.Invoke(this, new FocusedRowChangedEventArgs(p, lastFocused)); return; }
+                var col = FocusedColumn?.DgvColumn is DataGridViewColumn fc && fc.Visible ? fc : d.Columns.Cast<DataGridViewColumn>().Where(c => c.Visible).OrderBy(c => c.DisplayIndex).FirstOrDefault();
+                if (col == null) { lastFocused = value; return; }
+                try { d.CurrentCell = d.Rows[value].Cells[col.Index]; } catch (InvalidOperationException) { }
+                CheckFocus();
+            }
+        }
+        public bool IsFirstRow => FocusedRowHandle == 0;
+        public bool IsLastRow => FocusedRowHandle == RowCount - 1;
+        public void MoveFirst() => FocusedRowHandle = 0;
+        public void MoveLast() => FocusedRowHandle = RowCount - 1;
+        public void MoveNext() { if (FocusedRowHandle < RowCount - 1) FocusedRowHandle = FocusedRowHandle + 1; }
+        object SourceItem(int i)
+        {
+            if (list is DataView dv) return i >= 0 && i < dv.Table.Rows.Count ? dv.Table.Rows[i] : null;
+            return list != null && i >= 0 && i < list.Count ? list[i] : null;
+        }
+        static bool Same(object bound, object src) => ReferenceEquals(bound, src) || bound is DataRowView v && ReferenceEquals(v.Row, src);
+        public int GetRowHandle(int dataSourceIndex)
+        {
+            var o = SourceItem(dataSourceIndex); if (o == null) return GridControl.InvalidRowHandle;
+            if (!IsMain) { for (int h = 0; h < list.Count; h++) if (Same(list[h], o)) return h; return GridControl.InvalidRowHandle; }
+            foreach (DataGridViewRow r in Dgv.Rows) if (Same(r.DataBoundItem, o)) return r.Index;
+            return GridControl.InvalidRowHandle;
+        }
+        public int GetDataSourceRowIndex(int h) { var o = GetRow(h); return o == null || list == null ? -1 : o is DataRowView v ? v.Row.Table.Rows.IndexOf(v.Row) : list.IndexOf(o); }
+        public int ViewRowHandleToDataSourceIndex(int h) => GetDataSourceRowIndex(h);
+        public object GetRow(int h)
+        {
+            if (h < 0) return null;
+            if (IsMain) return h < Dgv.Rows.Count ? Dgv.Rows[h].DataBoundItem : null;
+            return list != null && h < list.Count ? list[h] : null;
+        }
+        public DataRow GetDataRow(int h) => (GetRow(h) as DataRowView)?.Row;
+        public DataRow GetFocusedDataRow() => GetDataRow(FocusedRowHandle);
+        public object GetRowCellValue(int h, string fieldName) => GetRowCellValue(h, Columns[fieldName] ?? new GridColumn { FieldName = fieldName });
+        public object GetRowCellValue(int h, GridColumn column) => ValueOf(GetRow(h), column);
+        public string GetRowCellDisplayText(int h, string fieldName) => GetRowCellDisplayText(h, Columns[fieldName]);
+        public string GetRowCellDisplayText(int h, GridColumn column) => DisplayText(GetDataSourceRowIndex(h), column, GetRowCellValue(h, column));
+        public object GetFocusedRowCellValue(string fieldName) => GetRowCellValue(FocusedRowHandle, fieldName);
+        public object GetFocusedRowCellValue(GridColumn column) => GetRowCellValue(FocusedRowHandle, column);
+        public object GetListSourceRowCellValue(int listSourceRowIndex, string fieldName) => ValueOf(SourceItem(listSourceRowIndex), Columns[fieldName] ?? new GridColumn { FieldName = fieldName });
+        public object GetListSourceRowCellValue(int listSourceRowIndex, GridColumn column) => GetListSourceRowCellValue(listSourceRowIndex, column.FieldName);
+        public void SetRowCellValue(int h, string fieldName, object value) => SetRowCellValue(h, Columns[fieldName] ?? new GridColumn { FieldName = fieldName }, value);
+        public void SetRowCellValue(int h, GridColumn column, object value)
+        {
+            var row = GetRow(h); if (row == null || column == null) return;
+            if (row is DataRowView drv) { if (drv.Row.Table.Columns.Contains(column.FieldName)) drv.Row[column.FieldName] = value ?? DBNull.Value; else return; }
+            else { var p = TypeDescriptor.GetProperties(row)[column.FieldName]; if (p == null || p.IsReadOnly) return; p.SetValue(row, value is DBNull ? null : value); }
+            if (IsMain && h < Dgv.Rows.Count) Dgv.InvalidateRow(h);
+            RaiseCellValueChanged(new CellValueChangedEventArgs(h, column, value));
+        }
+        public void SetFocusedRowCellValue(string fieldName, object value) => SetRowCellValue(FocusedRowHandle, fieldName, value);
+        public void SetFocusedRowCellValue(GridColumn column, object value) => SetRowCellValue(FocusedRowHandle, column, value);
+        internal object ValueOf(object row, GridColumn column)
+        {
+            if (row == null || column == null) return null;
+            if (row is DataRowView drv) return drv.Row.Table.Columns.Contains(column.FieldName) && drv.Row.RowState != DataRowState.Deleted ? drv[column.FieldName] : null;
+            if (row is DataRow dr) return dr.Table.Columns.Contains(column.FieldName) && dr.RowState != DataRowState.Deleted ? dr[column.FieldName] : null;
+            return TypeDescriptor.GetProperties(row)[column.FieldName]?.GetValue(row);
+        }
+        internal string DisplayText(int listIndex, GridColumn column, object value)
+        {
+            if (column == null) return value?.ToString() ?? "";
+            string t = column.DisplayFormat.FormatString.Length > 0 ? column.DisplayFormat.GetDisplayText(value) : column.ColumnEdit != null ? column.ColumnEdit.GetDisplayText(value) : value == null || value is DBNull ? "" : Convert.ToString(value);
+            var e = new CustomColumnDisplayTextEventArgs(listIndex, column, value, t);
+            CustomColumnDisplayText?.Invoke(this, e);
+            return e.DisplayText;
+        }
+        public event CustomColumnDisplayTextEventHandler CustomColumnDisplayText;
+        public event FocusedRowChangedEventHandler FocusedRowChanged;
+        public event FocusedColumnChangedEventHandler FocusedColumnChanged;
+        public event CellValueChangedEventHandler CellValueChanged, CellValueChanging;
+        public event ColumnEventHandler ColumnWidthChanged;
+        public event CancelEventHandler ShowingEditor;
+        public event ValidateRowEventHandler ValidateRow;
+        internal void RaiseCellValueChanged(CellValueChangedEventArgs e) => CellValueChanged?.Invoke(this, e);
+        internal void CheckFocus()
+        {
+            int h = FocusedRowHandle;
+            if (h != lastFocused) { int p = lastFocused; lastFocused = h; FocusedRowChanged?.Invoke(this, new FocusedRowChangedEventArgs(p, h)); }
+            var c = FocusedColumn;
+            if (IsMain && c != lastFocusedColumn) { var p = lastFocusedColumn; lastFocusedColumn = c; FocusedColumnChanged?.Invoke(this, new FocusedColumnChangedEventArgs(p, c)); }
+        }
+
+        internal virtual GridColumn CreateColumn() => new GridColumn();
+        public void PopulateColumns() => PopulateColumns(list);
+        public void PopulateColumns(object dataSource) { PopulateCore(dataSource); ColumnsChanged(); }
+        void PopulateCore(object dataSource)
+        {
+            var l = dataSource as IList ?? ListBindingHelper.GetList(dataSource) as IList;
+            populating = true;
+            try
+            {
+                Columns.Clear();
+                int i = 0;
+                foreach (PropertyDescriptor p in ListBindingHelper.GetListItemProperties(l ?? dataSource))
+                { var c = CreateColumn(); c.FieldName = p.Name; c.Caption = p.DisplayName; c.Name = "col" + p.Name; c.ValueType = p.PropertyType; Columns.Add(c); c.VisibleIndex = i++; }
+            }
+            finally { populating = false; }
+        }
+        bool populating;
+        internal override void Bind(IList l, bool populate = true)
+        {
+            list = l;
+            if (populate && Columns.Count == 0 && l != null) PopulateCore(l);
+            if (GridControl?.MainViewCore != this) return;
+            var d = Dgv; Hook(d);
+            GridControl.Binding = true;
+            try
+            {
+                d.DataSource = null; d.Columns.Clear();
+                foreach (GridColumn c in Columns) d.Columns.Add(c.MakeDgvColumn(l));
+                foreach (var c in Columns.Cast<GridColumn>().Where(c => c.Visible).OrderBy(c => c.VisibleIndex).Select((c, n) => new { c, n })) c.c.DgvColumn.DisplayIndex = c.n;
+                ApplyOptions(d);
+                d.DataSource = l;
+                Columns.Cast<GridColumn>().LastOrDefault(c => c.SortOrder != DevExpress.Data.ColumnSortOrder.None)?.ApplySort();
+            }
+            finally { GridControl.Binding = false; }
+            lastFocused = GridControl.InvalidRowHandle; CheckFocus();
+            RaiseDataSourceChanged();
+        }
+        internal virtual void ApplyOptions(DataGridView d) { }
+        internal void ColumnsChanged() { if (!populating && GridControl != null && GridControl.MainViewCore == this && list != null && !GridControl.Binding) Bind(list, false); }
+        public void RefreshData() { if (GridControl == null) return; int h = FocusedRowHandle; GridControl.Rebind(); if (h > 0 && h < RowCount) FocusedRowHandle = h; }
+        internal void RefreshRow(int h) { if (IsMain && h >= 0 && h < Dgv.Rows.Count) Dgv.InvalidateRow(h); }
+        public void RefreshRowCell(int h, GridColumn c) => RefreshRow(h);
+        public bool PostEditor() { if (editor != null) { var ed = editor; if (!Equals(ed.EditValue, GetRowCellValue(editRow, editCol))) SetRowCellValue(editRow, editCol, ed.EditValue); } if (IsMain) return Dgv.EndEdit(); return true; }
+        public void CloseEditor() { CloseInplace(true); if (IsMain) Dgv.EndEdit(); }
+        public void HideEditor() { CloseInplace(false); if (IsMain) Dgv.CancelEdit(); }
+        public void ShowEditor() { if (IsMain) Dgv.BeginEdit(true); }
+        public bool UpdateCurrentRow() { PostEditor(); var o = GetRow(FocusedRowHandle) as IEditableObject; o?.EndEdit(); return true; }
+        public void DeleteRow(int h) { var o = GetRow(h); if (o == null) return; if (o is DataRowView drv) drv.Delete(); else { list?.Remove(o); if (!(list is IBindingList)) RefreshData(); } }
+        public void DeleteSelectedRows() { foreach (var o in GetSelectedRows().Select(GetRow).ToList()) { if (o is DataRowView drv) drv.Delete(); else list?.Remove(o); } }
+        public void AddNewRow() { if (list is IBindingList bl && bl.AllowNew) { bl.AddNew(); MoveLast(); } }
+        public int LocateByValue(string fieldName, object value) => LocateByValue(0, Columns[fieldName] ?? new GridColumn { FieldName = fieldName }, value);
+        public int LocateByValue(int startRowHandle, GridColumn column, object value)
+        {
+            for (int h = Math.Max(0, startRowHandle); h < RowCount; h++) { var v = GetRowCellValue(h, column); if (Equals(v, value) || v != null && value != null && v.ToString() == value.ToString()) return h; }
+            return GridControl.InvalidRowHandle;
+        }
+        public int LocateByDisplayText(int startRowHandle, GridColumn column, string text)
+        {
+            for (int h = Math.Max(0, startRowHandle); h < RowCount; h++) if (GetRowCellDisplayText(h, column) == text) return h;
+            return GridControl.InvalidRowHandle;
+        }
+        public int SelectedRowsCount => GetSelectedRows().Length;
+        public int[] GetSelectedRows()
+        {
+            if (!IsMain) { int f = FocusedRowHandle; return f >= 0 ? new[] { f } : new int[0]; }
+            var s = Dgv.SelectedRows.Cast<DataGridViewRow>().Select(r => r.Index).Concat(Dgv.SelectedCells.Cast<DataGridViewCell>().Select(c => c.RowIndex)).Distinct().OrderBy(i => i).ToArray();
+            if (s.Length == 0 && FocusedRowHandle >= 0 && !Dgv.MultiSelect) return new[] { FocusedRowHandle };
+            return s;
+        }
+        public bool IsRowSelected(int h) => GetSelectedRows().Contains(h);
+        public void SelectRow(int h) { if (IsMain && h >= 0 && h < Dgv.Rows.Count) { Dgv.Rows[h].Selected = true; } }
+        public void UnselectRow(int h) { if (IsMain && h >= 0 && h < Dgv.Rows.Count) { Dgv.Rows[h].Selected = false; } }
+        public void ClearSelection() { if (IsMain) { Dgv.ClearSelection(); } }
+        public void SelectAll() { if (IsMain) { Dgv.SelectAll(); } }
+        public void ClearColumnsFilter() { ActiveFilterString = ""; }
+        public void ClearColumnErrors() { if (IsMain) foreach (DataGridViewRow r in Dgv.Rows) { r.ErrorText = ""; foreach (DataGridViewCell c in r.Cells) c.ErrorText = ""; } }
+        public void SetColumnError(GridColumn column, string errorText)
+        {
+            int h = FocusedRowHandle; if (!IsMain || h < 0) return;
+            if (column?.DgvColumn != null) Dgv.Rows[h].Cells[column.DgvColumn.Index].ErrorText = errorText ?? ""; else Dgv.Rows[h].ErrorText = errorText ?? "";
+        }
+        public bool HasColumnErrors => IsMain && Dgv.Rows.Cast<DataGridViewRow>().Any(r => r.ErrorText.Length > 0 || r.Cells.Cast<DataGridViewCell>().Any(c => c.ErrorText.Length > 0));
+        public int TopRowIndex { get => IsMain ? Math.Max(0, Dgv.FirstDisplayedScrollingRowIndex) : 0; set { if (IsMain && value >= 0 && value < Dgv.Rows.Count) Dgv.FirstDisplayedScrollingRowIndex = value; } }
+
+        internal override void HookMore(DataGridView d)
+        {
+            d.CurrentCellChanged += (s, e) => { if (GridControl?.MainViewCore == this && !GridControl.Binding && d.CurrentCell != null) CheckFocus(); };
+            d.CellBeginEdit += (s, e) =>
+            {
+                if (GridControl?.MainViewCore != this) return; var c = new CancelEventArgs(); ShowingEditor?.Invoke(this, c); e.Cancel = c.Cancel;
+                var col = Columns.ForDgv(d.Columns[e.ColumnIndex]); var item = c.Cancel ? null : EditorFor(e.RowIndex, col, true);
+                if (item == null || item is RepositoryItemCheckEdit) return;
+                e.Cancel = true; int r = e.RowIndex; d.BeginInvoke(new Action(() => ShowInplace(r, col, item)));
+            };
+            d.CellClick += (s, e) => { if (GridControl?.MainViewCore == this && e.RowIndex >= 0 && e.ColumnIndex >= 0 && !d.ReadOnly && !d.Columns[e.ColumnIndex].ReadOnly && !(d.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn)) d.BeginEdit(true); };
+            d.CurrentCellChanged += (s, e) => { if (editor != null) CloseInplace(true); };
+            d.Scroll += (s, e) => { if (editor != null) CloseInplace(true); };
+            d.MouseDown += (s, e) => { if (editor != null) CloseInplace(true); };
+            d.CellValueChanged += (s, e) =>
+            {
+                if (GridControl?.MainViewCore != this || GridControl.Binding || e.RowIndex < 0 || e.ColumnIndex < 0) return;
+                var col = Columns.ForDgv(d.Columns[e.ColumnIndex]);
+                if (col == null) return;
+                CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(e.RowIndex, col, GetRowCellValue(e.RowIndex, col)));
+            };
+            d.CurrentCellDirtyStateChanged += (s, e) =>
+            {
+                if (GridControl?.MainViewCore != this || d.CurrentCell == null) return;
+                var col = Columns.ForDgv(d.Columns[d.CurrentCell.ColumnIndex]);
+                CellValueChanging?.Invoke(this, new CellValueChangedEventArgs(d.CurrentCell.RowIndex, col, d.CurrentCell.EditedFormattedValue));
+                if (d.CurrentCell is DataGridViewCheckBoxCell) d.CommitEdit(DataGridViewDataErrorContexts.Commit);
+            };
+            d.CellContentClick += (s, e) =>
+            {
+                if (GridControl?.MainViewCore != this || e.RowIndex < 0 || e.ColumnIndex < 0 || !(d.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn) || d.Columns[e.ColumnIndex].ReadOnly) return;
+                if (d.IsCurrentCellDirty) d.CommitEdit(DataGridViewDataErrorContexts.Commit);
+                var col = Columns.ForDgv(d.Columns[e.ColumnIndex]);
+                if (EditorFor(e.RowIndex, col, true) is RepositoryItemCheckEdit ce)
+                {
+                    var ed = ce.CreateEditor(); ed.EditValue = d.Rows[e.RowIndex].Cells[e.ColumnIndex].Value; editor = ed;
+                    try { ce.RaiseCheckedChanged(ed); } finally { editor = null; }
+                }
+            };
+            d.RowValidating += (s, e) =>
+            {
+                if (GridControl?.MainViewCore != this || ValidateRow == null || e.RowIndex >= d.Rows.Count || !d.IsCurrentRowDirty) return;
+                var v = new ValidateRowEventArgs(e.RowIndex, GetRow(e.RowIndex)); ValidateRow(this, v);
+                if (!v.Valid) e.Cancel = true;
+            };
+            d.ColumnWidthChanged += (s, e) => { if (GridControl?.MainViewCore == this && !GridControl.Binding) { var c = Columns.ForDgv(e.Column); if (c != null) { c.width = e.Column.Width; ColumnWidthChanged?.Invoke(this, new ColumnEventArgs(c)); } } };
+            d.CellFormatting += (s, e) =>
+            {
+                if (GridControl?.MainViewCore != this || e.RowIndex < 0 || e.ColumnIndex < 0) return;
+                var col = Columns.ForDgv(d.Columns[e.ColumnIndex]); if (col == null) return;
+                object v = e.Value;
+                if (!(d.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn) && !(d.Columns[e.ColumnIndex] is DataGridViewImageColumn))
+                { e.Value = DisplayText(GetDataSourceRowIndex(e.RowIndex), col, v); e.FormattingApplied = true; }
+                FormatCell(e.RowIndex, col, e.CellStyle, v);
+            };
+        }
+        internal virtual void FormatCell(int h, GridColumn col, DataGridViewCellStyle style, object value) { }
+        internal override void Detach() { }
+    }
+
+}
