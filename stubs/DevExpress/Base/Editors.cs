@@ -185,6 +185,7 @@ namespace DevExpress.XtraEditors
             OnPropertiesChanged();
         }
         protected virtual TextBox CreateBox() => new TextBox();
+        protected virtual bool ShowRawWhileFocused => true;
         protected override void OnAppearanceChanged()
         {
             base.OnAppearanceChanged();
@@ -201,7 +202,7 @@ namespace DevExpress.XtraEditors
         }
         protected override void UpdateDisplay()
         {
-            var t = box.Focused && EditValue is string s ? s : DisplayText;
+            var t = ShowRawWhileFocused && box.Focused && EditValue is string s ? s : DisplayText;
             if (box.Text != t) { syncing = true; box.Text = t; syncing = false; }
         }
         protected internal override void OnPropertiesChanged()
@@ -254,7 +255,7 @@ namespace DevExpress.XtraEditors
             buttons.Clear(); map.Clear();
             var p = Properties;
             box.Visible = p.TextEditStyle != TextEditStyles.HideTextEditor;
-            if (p.TextEditStyle == TextEditStyles.DisableTextEditor) box.ReadOnly = true;
+            if (p.TextEditStyle == TextEditStyles.DisableTextEditor) { box.ReadOnly = true; if (!p.ReadOnly && !p.Appearance.Options.UseBackColor) box.BackColor = SystemColors.Window; }
             for (int i = p.Buttons.Count - 1; i >= 0; i--)
             {
                 var eb = p.Buttons[i];
@@ -960,15 +961,53 @@ namespace DevExpress.XtraEditors
 
     public class TokenEdit : TextEdit
     {
+        public TokenEdit()
+        {
+            box.Click += (s, e) => { var t = TokenAtCaret(); if (t != null) Properties.RaiseTokenClick(this, new TokenEditTokenClickEventArgs(t.Description, t.Value)); };
+            box.DoubleClick += (s, e) => { var t = TokenAtCaret(); if (t != null) Properties.RaiseTokenDoubleClick(this, new TokenEditTokenClickEventArgs(t.Description, t.Value)); };
+        }
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemTokenEdit();
         public new RepositoryItemTokenEdit Properties => (RepositoryItemTokenEdit)base.Properties;
-        protected override void OnLeave(EventArgs e)
+        protected override void OnBoxTextChanged() { }
+        protected override bool ShowRawWhileFocused => false;
+        protected override void OnLeave(EventArgs e) { AcceptTyped(); base.OnLeave(e); }
+        void AcceptTyped()
         {
-            foreach (var s in box.Text.Split(Properties.Separators.Count > 0 ? Properties.Separators.ToArray() : new[] { "," }, StringSplitOptions.RemoveEmptyEntries))
-                if (s.Trim().Length > 0 && Properties.RaiseValidateToken(this, s.Trim())) { var found = false; foreach (var t in Properties.Tokens) if (t.Description == s.Trim()) found = true; if (!found) Properties.Tokens.Add(new TokenEditToken(s.Trim())); }
-            base.OnLeave(e);
+            var shown = DisplayText ?? "";
+            if (box.Text == shown || !box.Text.StartsWith(shown)) { UpdateDisplay(); return; }
+            var typed = box.Text.Substring(shown.Length).Trim(' ', ',');
+            if (typed.Length == 0) { UpdateDisplay(); return; }
+            var a = new TokenEditValidateTokenEventArgs(typed);
+            Properties.RaiseValidateToken(this, a);
+            if (a.IsValid && !GetTokenList().Exists(t => t.Description == typed))
+            {
+                var t = new TokenEditToken(typed, a.Value ?? typed);
+                if (!Properties.Tokens.Contains(t)) Properties.Tokens.Add(t);
+                var v = Convert.ToString(EditValue);
+                ChangeEditValue(v.Length == 0 ? Convert.ToString(t.Value) : v + Properties.Separator + t.Value, true);
+            }
+            UpdateDisplay();
         }
-        public List<TokenEditToken> GetTokenList() => new List<TokenEditToken>(Properties.Tokens);
+        public List<TokenEditToken> GetTokenList() => Properties.TokensOf(EditValue);
+        TokenEditToken TokenAtCaret()
+        {
+            int pos = box.SelectionStart, at = 0;
+            foreach (var t in GetTokenList()) { var end = at + (t.Description ?? "").Length; if (pos >= at && pos <= end) return t; at = end + 2; }
+            return null;
+        }
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            base.OnKeyDown(e);
+            if (e.Handled || Properties.ReadOnly) return;
+            if (e.KeyCode == Keys.Enter) { AcceptTyped(); e.Handled = true; return; }
+            if ((e.KeyCode != Keys.Back && e.KeyCode != Keys.Delete) || box.SelectionStart > (DisplayText ?? "").Length) return;
+            var t = TokenAtCaret();
+            if (t == null) return;
+            var rest = GetTokenList(); rest.Remove(t);
+            ChangeEditValue(rest.Count == 0 ? null : string.Join(Properties.Separator, rest.ConvertAll(x => Convert.ToString(x.Value))), true);
+            Properties.RaiseTokenRemoved(this, new TokenEditTokenRemovedEventArgs(t));
+            e.Handled = true; e.SuppressKeyPress = true;
+        }
         public event TokenEditTokenClickEventHandler TokenClick { add => Properties.TokenClick += value; remove => Properties.TokenClick -= value; }
         public event TokenEditTokenClickEventHandler TokenDoubleClick { add => Properties.TokenDoubleClick += value; remove => Properties.TokenDoubleClick -= value; }
         public event TokenEditTokenRemovedEventHandler TokenRemoved { add => Properties.TokenRemoved += value; remove => Properties.TokenRemoved -= value; }

@@ -1,6 +1,7 @@
 // Stand-in for DevExpress's WinForms library: repository items (editor settings shared by editors and grid columns).
 using System;
 using System.Collections;
+using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.ComponentModel;
 using System.Data;
@@ -59,7 +60,6 @@ namespace DevExpress.XtraEditors.Repository
         public virtual DevExpress.XtraEditors.ViewInfo.BaseEditViewInfo CreateViewInfo() => new DevExpress.XtraEditors.ViewInfo.BaseEditViewInfo(this);
         public virtual DevExpress.XtraEditors.Drawing.BaseEditPainter CreatePainter() => new DevExpress.XtraEditors.Drawing.BaseEditPainter();
         public virtual string GetDisplayText(object editValue) => GetDisplayTextCore(editValue);
-        public string GetDisplayText(FormatInfo format, object editValue) => GetDisplayText(editValue);
         protected virtual string GetDisplayTextCore(object editValue) => editValue == null || editValue is DBNull ? NullText : DisplayFormat.GetDisplayText(editValue);
 
         public event EventHandler EditValueChanged;
@@ -95,7 +95,6 @@ namespace DevExpress.XtraEditors.Repository
     public class RepositoryItemCollection : Collection<RepositoryItem>
     {
         public void AddRange(RepositoryItem[] items) { foreach (var i in items) Add(i); }
-        public RepositoryItem Add(string editorName) { var i = new RepositoryItemTextEdit(); Add(i); return i; }
         public RepositoryItem this[string name] { get { foreach (var i in this) if (i.Name == name) return i; return null; } }
     }
 
@@ -121,7 +120,6 @@ namespace DevExpress.XtraEditors.Repository
         public DefaultBoolean AllowNullInput { get; set; }
         public string EditMask { get => Mask.EditMask; set => Mask.EditMask = value; }
         protected override BaseEdit CreateEditorCore() => new TextEdit();
-        protected override string GetDisplayTextCore(object v) => v == null || v is DBNull ? NullText : DisplayFormat.GetDisplayText(v);
     }
 
     public class RepositoryItemPageNumberEdit : RepositoryItemTextEdit
@@ -323,6 +321,7 @@ namespace DevExpress.XtraEditors.Repository
         {
             if (ListHelper.Same(v, ValueChecked) || (v is bool b && b)) return CheckState.Checked;
             if (ListHelper.Same(v, ValueUnchecked) || v is bool) return CheckState.Unchecked;
+            if (ValueChecked is bool && v != null && Type.GetTypeCode(v.GetType()) >= TypeCode.SByte && Type.GetTypeCode(v.GetType()) <= TypeCode.Decimal) return Convert.ToDecimal(v) != 0 ? CheckState.Checked : CheckState.Unchecked;
             return AllowGrayed ? CheckState.Indeterminate : CheckState.Unchecked;
         }
         protected override string GetDisplayTextCore(object v) => StateOf(v) == CheckState.Checked ? "Checked" : "Unchecked";
@@ -463,7 +462,22 @@ namespace DevExpress.XtraEditors.Repository
         internal void RaiseTokenClick(object s, TokenEditTokenClickEventArgs e) => TokenClick?.Invoke(s, e);
         internal void RaiseTokenDoubleClick(object s, TokenEditTokenClickEventArgs e) => TokenDoubleClick?.Invoke(s, e);
         internal void RaiseTokenRemoved(object s, TokenEditTokenRemovedEventArgs e) => TokenRemoved?.Invoke(s, e);
-        internal bool RaiseValidateToken(object s, string text) { if (ValidateToken == null) return true; var e = new TokenEditValidateTokenEventArgs(text); ValidateToken(s, e); return e.IsValid; }
+        internal void RaiseValidateToken(object s, TokenEditValidateTokenEventArgs e) => ValidateToken?.Invoke(s, e);
+        internal string Separator => Separators.Count > 0 ? Separators[0] : ",";
+        internal List<TokenEditToken> TokensOf(object editValue)
+        {
+            var l = new List<TokenEditToken>();
+            var text = editValue == null || editValue is DBNull ? "" : Convert.ToString(editValue);
+            foreach (var part in text.Split(Separators.Count > 0 ? Separators.ToArray() : new[] { "," }, StringSplitOptions.RemoveEmptyEntries))
+            {
+                var v = part.Trim(); if (v.Length == 0) continue;
+                TokenEditToken found = null;
+                foreach (var t in Tokens) if (Convert.ToString(t.Value) == v) { found = t; break; }
+                l.Add(found ?? new TokenEditToken(v, v));
+            }
+            return l;
+        }
+        protected override string GetDisplayTextCore(object v) => string.Join(", ", TokensOf(v).ConvertAll(t => t.Description));
         protected override BaseEdit CreateEditorCore() => new TokenEdit();
     }
 }
