@@ -235,7 +235,7 @@ Public Class ArchiveDelete
         Try
             GetArchiveDetails(AID)
         Catch ex As Exception
-            WriteLogError(LogLocation.errorLogFile, ex)
+            WriteLogError(LogLocation.Client, ex)
         End Try
     End Sub
 
@@ -278,7 +278,7 @@ Public Class ArchiveDelete
                 ADDINDEXVALUE = IIf(IsDBNull(dt.Rows(0)("ADDINDEXVALUE")), Nothing, dt.Rows(0)("ADDINDEXVALUE"))
             End If
         Catch ex As Exception
-            WriteLogError(LogLocation.errorLogFile, ex)
+            WriteLogError(LogLocation.Client, ex)
         Finally
             dt.Dispose()
             arrParam = Nothing
@@ -300,7 +300,7 @@ Public Class ArchiveDelete
             Return objDB.storeProcedureDataset("ARC_GETDATA", arrParam, arrValue, Nothing, Nothing, Nothing, Nothing)
 
         Catch ex As Exception
-            WriteLogError(LogLocation.eventLog, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return Nothing
         Finally
             arrParam = Nothing
@@ -331,7 +331,7 @@ Public Class ArchiveDelete
             Next i
             Return lst
         Catch ex As Exception
-            WriteLogError(LogLocation.errorLogFile, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return Nothing
         Finally
             arrParam = Nothing
@@ -351,7 +351,7 @@ Public Class ArchiveDelete
             ' True only means the procedure ran without an exception, not that a row was removed.
             Return True
         Catch ex As Exception
-            WriteLogError(LogLocation.errorLogFile, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         Finally
             pname = Nothing
@@ -410,7 +410,7 @@ Public Class ArchiveDelete
             Return True
 
         Catch ex As Exception
-            WriteLogError(LogLocation.eventLog, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         Finally
             arrParam = Nothing

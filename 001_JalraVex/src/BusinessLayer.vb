@@ -105,7 +105,7 @@ Public Class EMAILTEMPLATES
             End If
             Return True
         Catch ex As Exception
-            WriteLogError(LogLocation.General, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         End Try
     End Function
@@ -130,7 +130,7 @@ Public Class EMAILTEMPLATES
                 Return True
             End If
         Catch ex As Exception
-            WriteLogError(LogLocation.General, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         End Try
     End Function
@@ -183,7 +183,7 @@ Public Class EMAILTEMPLATES
             Dim ds As DataSet = objDB.storeProcedureDataset("ET_ADDEDIT_EMAILTEMPLATE", arrParam, arrValue)
             Return True
         Catch ex As Exception
-            WriteLogError(LogLocation.General, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         End Try
     End Function
@@ -232,7 +232,7 @@ Public Class EMAILTEMPLATES
             Dim ds As DataSet = objDB.storeProcedureDataset("ET_ADDEDIT_EMAILTEMPLATE", arrParam, arrValue)
             Return True
         Catch ex As Exception
-            WriteLogError(LogLocation.General, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         End Try
     End Function
@@ -245,7 +245,7 @@ Public Class EMAILTEMPLATES
             objDB.storeProcedureNonQuery("ET_DELETEEMAILTEMPLATE", arrParam, arrValue)
             Return True
         Catch ex As Exception
-            WriteLogError(LogLocation.General, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         End Try
     End Function
@@ -280,7 +280,7 @@ Public Class EMAILTEMPLATES
             objDB.storeProcedureNonQuery("ET_ADDEMAILTEMPLATE_LOG", arrParam, arrValue)
             Return True
         Catch ex As Exception
-            WriteLogError(LogLocation.General, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         End Try
     End Function
@@ -325,7 +325,7 @@ Public Class EMAILTEMP_CATEGORY
             End If
 
         Catch ex As Exception
-            WriteLogError(LogLocation.General, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         End Try
     End Function
@@ -348,7 +348,7 @@ Public Class EMAILTEMP_CATEGORY
             Return True
         Catch ex As Exception
 
-            WriteLogError(LogLocation.General, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
 
         Finally
@@ -373,7 +373,7 @@ Public Class EMAILTEMP_CATEGORY
             objDB.storeProcedureNonQuery("ET_ADDEDITEMAILTEMPCATEGORY", arrParam, arrValue)
             Return True
         Catch ex As Exception
-            WriteLogError(LogLocation.General, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         End Try
     End Function
@@ -386,7 +386,7 @@ Public Class EMAILTEMP_CATEGORY
             objDB.storeProcedureNonQuery("ET_DELETEEMAILTEMP_CATEGORY", arrParam, arrValue)
             Return True
         Catch ex As Exception
-            WriteLogError(LogLocation.General, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         End Try
     End Function
@@ -409,7 +409,7 @@ Public Class EMAILTEMP_CATEGORY
                 Return True
             End If
         Catch ex As Exception
-            WriteLogError(LogLocation.General, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         End Try
     End Function

@@ -61,7 +61,7 @@ Public Class Flag
             Return CBool(objDB.cmdExecuteScalar("SELECT DBO.ISFLAGEXIST('" & Replace(FileFolderID, "'", "''") & "') ", False))
 
         Catch ex As Exception
-            WriteLogError(LogLocation.Database, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         End Try
     End Function
@@ -70,7 +70,7 @@ Public Class Flag
         Try
             Return CBool(objDB.cmdExecuteScalar("SELECT DBO.ISFLAGMAINTAINVERSION('" & Replace(FileFolderID, "'", "''") & "') ", False))
         Catch ex As Exception
-            WriteLogError(LogLocation.Database, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         End Try
     End Function
@@ -139,7 +139,7 @@ Public Class Flag
             Me.FlagImageID = arrReturn(0)
             Return True
         Catch ex As Exception
-            WriteLogError(LogLocation.Database, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         Finally
             arrParam = Nothing
@@ -285,7 +285,7 @@ Public Class Flag
             returnValue = arrReturn(1)
             Exit Function
         Catch ex As Exception
-            WriteLogError(LogLocation.Database, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         Finally
             arrParam = Nothing
@@ -315,7 +315,7 @@ Public Class Flag
 
             Return objDB.storeProcedureDataTable("GETFLAGDETAILS", arrParam, arrValue, Nothing)
         Catch ex As Exception
-            WriteLogError(LogLocation.File, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return Nothing
         Finally
             arrParam = Nothing
@@ -356,7 +356,7 @@ Public Class Flag
             End If
             Exit Sub
         Catch ex As Exception
-            WriteLogError(LogLocation.File, ex)
+            WriteLogError(LogLocation.Client, ex)
             Exit Sub
         Finally
             dTable.Dispose()
@@ -375,7 +375,7 @@ Public Class Flag
             ' values.
             GetFlagByID(FLAGID)
         Catch ex As Exception
-            WriteLogError(LogLocation.File, ex)
+            WriteLogError(LogLocation.Client, ex)
         End Try
     End Sub
 

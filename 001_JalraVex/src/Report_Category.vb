@@ -45,7 +45,7 @@ Public Class Report_Category
             End If
             Return False
         Catch ex As Exception
-            GalbeRio.WriteLogError(GalbeRio.LogLocation.MainLog, ex)
+            GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             Return False
         End Try
     End Function
@@ -66,7 +66,7 @@ Public Class Report_Category
             objDB.storeProcedureNonQuery("ADDEDITCATEGORY", arrParam, arrValue)
             Return True
         Catch ex As Exception
-            GalbeRio.WriteLogError(GalbeRio.LogLocation.MainLog, ex)
+            GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             Return False
         Finally
             arrParam = Nothing
@@ -90,7 +90,7 @@ Public Class Report_Category
             objDB.storeProcedureNonQuery("ADDEDITCATEGORY", arrParam, arrValue)
             Return True
         Catch ex As Exception
-            GalbeRio.WriteLogError(GalbeRio.LogLocation.MainLog, ex)
+            GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             Return False
         End Try
     End Function
@@ -107,7 +107,7 @@ Public Class Report_Category
             objDB.storeProcedureNonQuery("DELETECATEGORY", arrParam, arrValue)
             Return True
         Catch ex As Exception
-            GalbeRio.WriteLogError(GalbeRio.LogLocation.MainLog, ex)
+            GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             Return False
         End Try
     End Function
@@ -132,7 +132,7 @@ Public Class Report_Category
                 Return True
             End If
         Catch ex As Exception
-            GalbeRio.WriteLogError(GalbeRio.LogLocation.MainLog, ex)
+            GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             Return False
         End Try
 

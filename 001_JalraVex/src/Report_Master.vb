@@ -689,7 +689,7 @@ Public Class Report_Master
 
             Return True
         Catch ex As Exception
-            WriteLogError(LogLocation.BusinessLogicLayer, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         End Try
     End Function
@@ -720,7 +720,7 @@ Public Class Report_Master
                 Return True
             End If
         Catch ex As Exception
-            WriteLogError(LogLocation.BusinessLogicLayer, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         End Try
     End Function
@@ -741,7 +741,7 @@ Public Class Report_Master
             objDB.storeProcedureNonQuery("DELETEREPORT", arrParam, arrValue)
             Return True
         Catch ex As Exception
-            WriteLogError(LogLocation.BusinessLogicLayer, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         End Try
     End Function
@@ -951,7 +951,7 @@ Public Class Report_Master
 
             Return True
         Catch ex As Exception
-            WriteLogError(LogLocation.BusinessLogicLayer, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         End Try
     End Function
@@ -1085,7 +1085,7 @@ Public Class Report_Master
 
             Return True
         Catch ex As Exception
-            WriteLogError(LogLocation.BusinessLogicLayer, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         End Try
     End Function

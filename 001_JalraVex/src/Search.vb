@@ -371,6 +371,7 @@ Partial Public Class Search : Implements ISearch, IDisposable
         FromSavedSearch = 3
         FromQuickSearch = 4
         FromOpenvault = 5
+        API = 6
     End Enum
 End Class
 

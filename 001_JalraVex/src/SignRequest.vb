@@ -150,6 +150,8 @@ Public Interface IArchiveDelete
     Property LOCATION() As String
     Property ADDINDEXID() As String
     Property ADDINDEXVALUE() As String
+    Sub GetArchiveDetails(ByVal AID As Integer)
+    Function SaveArchive(ByVal mode As SaveMode, ByRef objArc As ArchiveDelete) As Boolean
 End Interface
 
 ''' <summary>

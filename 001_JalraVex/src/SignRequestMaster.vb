@@ -218,7 +218,7 @@ Public Class SignRequestMaster
             objDB.cmdExecuteNonQuery(strsql, Nothing, Nothing, Nothing, Nothing)
             Return True
         Catch ex As Exception
-            WriteLogError(LogLocation.Class_Module, ex)
+            WriteLogError(LogLocation.Client, ex)
             ' Any failure is logged and reported as False, so the caller cannot tell which step
             ' failed.
             Return False
@@ -238,7 +238,7 @@ Public Class SignRequestMaster
             objDB.storeProcedureDataTable("SIGNREQUEST_COMPLETED", arrParam, arrValue, Nothing)
             Return True
         Catch ex As Exception
-            WriteLogError(LogLocation.Form_Module, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         Finally
             arrParam = Nothing
@@ -385,7 +385,7 @@ Public Class SignRequestMaster
 
             Return True
         Catch ex As Exception
-            WriteLogError(LogLocation.Class_Module, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         End Try
     End Function
@@ -423,7 +423,7 @@ Public Class SignRequestMaster
             objDB.storeProcedureNonQuery("SIGNREQUEST_CANCEL", alParam, alValue, alType, alReturn, alDbType, alSize)
 
         Catch ex As Exception
-            WriteLogError(LogLocation.Class_Module, ex)
+            WriteLogError(LogLocation.Client, ex)
 
         End Try
     End Function
@@ -694,7 +694,7 @@ Public Class SignRequestMaster
             Return True
 
         Catch ex As Exception
-            WriteLogError(LogLocation.Class_Module, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
 
         End Try
@@ -721,7 +721,7 @@ Public Class SignRequestMaster
 
             Return objDB.storeProcedureDataTable("SIGNREQUEST_LISTING", arrParam, arrValue, Nothing)
         Catch ex As Exception
-            WriteLogError(LogLocation.Form_Module, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return Nothing
         Finally
             arrParam = Nothing
@@ -766,7 +766,7 @@ Public Class SignRequestMaster
 
             Return arrReturn(0)
         Catch ex As Exception
-            WriteLogError(LogLocation.Form_Module, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return ""
         Finally
             arrParam = Nothing
@@ -806,7 +806,7 @@ Public Class SignRequestMaster
             ' recipient is reported.
             Return arrReturn(0).ToString
         Catch ex As Exception
-            WriteLogError(LogLocation.Form_Module, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return ""
         Finally
             arrParam = Nothing
@@ -839,7 +839,7 @@ Public Class SignRequestMaster
             Return True
 
         Catch ex As Exception
-            WriteLogError(LogLocation.Form_Module, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return Nothing
         Finally
             arrParam = Nothing

@@ -60,7 +60,7 @@ Public Class EFormSaveFilledEForm
             FORMDATA = objds.Rows(0).Item("FORMDATA")
             objds.Dispose()
         Catch ex As Exception
-            WriteLogError(GalbeRio.LogLocation.DB, ex)
+            WriteLogError(GalbeRio.LogLocation.Client, ex)
         End Try
     End Sub
 End Class

@@ -139,7 +139,7 @@ Public Class EMAILCOLLECTION
             objDB.storeProcedureNonQuery("ADDEDIT_EMAILCOLLECTION", arrParam, arrValue)
             Return True
         Catch ex As Exception
-            WriteLogError(GalbeRio.LogLocation.DB, ex)
+            WriteLogError(GalbeRio.LogLocation.Client, ex)
             Return False
         End Try
 
@@ -173,7 +173,7 @@ Public Class EMAILCOLLECTION
             arrValue.Add(Me.VISIBILITY)
             Return objDB.storeProcedureDataset("ADDEDIT_EMAILCOLLECTION", arrParam, arrValue, Nothing, Nothing, Nothing, Nothing)
         Catch ex As Exception
-            WriteLogError(GalbeRio.LogLocation.DB, ex)
+            WriteLogError(GalbeRio.LogLocation.Client, ex)
             Return Nothing
         End Try
 
@@ -221,7 +221,7 @@ Public Class EMAILCOLLECTION
             End If
 
         Catch ex As Exception
-            WriteLogError(GalbeRio.LogLocation.DB, ex)
+            WriteLogError(GalbeRio.LogLocation.Client, ex)
             Return False
         End Try
 
@@ -250,7 +250,7 @@ Public Class EMAILCOLLECTION
             objDB.storeProcedureNonQuery("ADDEDIT_EMAILCOLLECTION", arrParam, arrValue)
             Return True
         Catch ex As Exception
-            WriteLogError(GalbeRio.LogLocation.DB, ex)
+            WriteLogError(GalbeRio.LogLocation.Client, ex)
             Return False
         End Try
 
@@ -289,7 +289,7 @@ Public Class EMAILCOLLECTION
             objDB.storeProcedureNonQuery("ADDEDIT_EMAILCOLLECTION", arrParam, arrValue)
             Return True
         Catch ex As Exception
-            WriteLogError(GalbeRio.LogLocation.DB, ex)
+            WriteLogError(GalbeRio.LogLocation.Client, ex)
             Return False
         End Try
 
@@ -325,7 +325,7 @@ Public Class EMAILCOLLECTION
             objDB.storeProcedureDataset("ADDEDIT_EMAILCOLLECTION", oDs, arrParam, arrValue, Nothing, Nothing)
             Return oDs
         Catch ex As Exception
-            WriteLogError(GalbeRio.LogLocation.DB, ex)
+            WriteLogError(GalbeRio.LogLocation.Client, ex)
             Return Nothing
         End Try
     End Function
@@ -343,7 +343,7 @@ Public Class EMAILCOLLECTION
             End If
 
         Catch ex As Exception
-            WriteLogError(GalbeRio.LogLocation.DB, ex)
+            WriteLogError(GalbeRio.LogLocation.Client, ex)
             Return False
         End Try
     End Function

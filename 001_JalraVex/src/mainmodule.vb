@@ -38,7 +38,7 @@ Public Module mainmodule
         End Try
     End Sub
 
-    Private Sub CloseConnection()
+    Public Sub CloseConnection()
         Try
             If Not (objDB Is Nothing) Then
                 objDB.closeConnection()

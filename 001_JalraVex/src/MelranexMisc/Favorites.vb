@@ -54,7 +54,7 @@ Public Class Favorites
             arrValue.Add(UserID)
             Return objDB.storeProcedureDataTable("GETFAVORITES", arrParam, arrValue)
         Catch ex As Exception
-            WriteLogError(LogLocation.Miscellaneous, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return Nothing
         Finally
             ' The lists declared inside Try are out of scope here, so these lines clear the outer
@@ -88,7 +88,7 @@ Public Class Favorites
 
             Return True
         Catch ex As Exception
-            WriteLogError(LogLocation.Miscellaneous, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         Finally
             arrParam = Nothing
@@ -115,7 +115,7 @@ Public Class Favorites
             Return True
 
         Catch ex As Exception
-            WriteLogError(LogLocation.Miscellaneous, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         End Try
 

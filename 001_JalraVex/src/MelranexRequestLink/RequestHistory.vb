@@ -265,7 +265,7 @@ Namespace MelranexRequestLink
                 Return True
 
             Catch ex As Exception
-                WriteLogError(LogLocation.LogAll, ex)
+                WriteLogError(LogLocation.Client, ex)
                 Return False
             Finally
                 paramList = Nothing
@@ -299,7 +299,7 @@ Namespace MelranexRequestLink
 
             Catch ex As Exception
 
-                WriteLogError(LogLocation.LogAll, ex)
+                WriteLogError(LogLocation.Client, ex)
                 Return Nothing
             Finally
                 arrParam = Nothing

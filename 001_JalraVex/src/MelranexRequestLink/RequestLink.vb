@@ -60,7 +60,7 @@ Namespace MelranexRequestLink
             Try
                 GetRequestLinkDetails(TokenID)
             Catch ex As Exception
-                WriteLogError(ModMain.LogLocation.Local, ex)
+                WriteLogError(ModMain.LogLocation.Client, ex)
             End Try
         End Sub
 
@@ -120,7 +120,7 @@ Namespace MelranexRequestLink
                     Me.EMAILEDTOEMAIL = dt.Rows(0)("EMAILEDTOEMAIL").ToString()
                 End If
             Catch ex As Exception
-                WriteLogError(ModMain.LogLocation.Local, ex)
+                WriteLogError(ModMain.LogLocation.Client, ex)
             Finally
                 ' dt can be disposed here because every needed value has already been copied into
                 ' the properties.
@@ -154,7 +154,7 @@ Namespace MelranexRequestLink
                 ' obtained.
                 Return objDB.storeProcedureDataTable("REQUEST_LISTING", arrParam, arrValue, Nothing)
             Catch ex As Exception
-                WriteLogError(ModMain.LogLocation.Local, ex)
+                WriteLogError(ModMain.LogLocation.Client, ex)
                 Return Nothing
             Finally
                 arrParam = Nothing
@@ -201,7 +201,7 @@ Namespace MelranexRequestLink
                 objDB.storeProcedureNonQuery("SHARE_UPDATEEMAIL", arrParam, arrValue, arrDirection, arrOutput, arrPType, arrParamLen)
                 Return True
             Catch ex As Exception
-                WriteLogError(LogLocation.Local, ex)
+                WriteLogError(LogLocation.Client, ex)
                 Return False
             Finally
                 arrParam = Nothing
@@ -425,7 +425,7 @@ Namespace MelranexRequestLink
                 objDB.storeProcedureNonQuery("REQUEST_LINK", arrParam, arrValue, arrDirection, arrOutput, arrPType, arrParamLen)
                 Return True
             Catch ex As Exception
-                WriteLogError(LogLocation.Local, ex)
+                WriteLogError(LogLocation.Client, ex)
                 Return False
             Finally
                 arrParam = Nothing

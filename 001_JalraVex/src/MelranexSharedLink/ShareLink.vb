@@ -80,7 +80,7 @@ Namespace MelranexSharedLink
             Try
                 GetSharedLinkDetails(TokenID)
             Catch ex As Exception
-                WriteLogError(LogLocation.BL, ex)
+                WriteLogError(LogLocation.Client, ex)
             End Try
         End Sub
 
@@ -139,7 +139,7 @@ Namespace MelranexSharedLink
 
                 End If
             Catch ex As Exception
-                WriteLogError(LogLocation.BL, ex)
+                WriteLogError(LogLocation.Client, ex)
             Finally
                 ' The row values have already been copied into properties, so the table can be
                 ' released here.
@@ -306,7 +306,7 @@ Namespace MelranexSharedLink
                 Return True
 
             Catch ex As Exception
-                WriteLogError(LogLocation.BL, ex)
+                WriteLogError(LogLocation.Client, ex)
                 Return False
             Finally
                 arrParam = Nothing
@@ -360,7 +360,7 @@ Namespace MelranexSharedLink
                 Return True
 
             Catch ex As Exception
-                WriteLogError(LogLocation.BL, ex)
+                WriteLogError(LogLocation.Client, ex)
                 Return False
             Finally
                 arrParam = Nothing
@@ -396,7 +396,7 @@ Namespace MelranexSharedLink
                 Return objDB.storeProcedureDataTable("SHARE_LISTING", arrParam, arrValue, Nothing)
 
             Catch ex As Exception
-                WriteLogError(LogLocation.BL, ex)
+                WriteLogError(LogLocation.Client, ex)
                 Return Nothing
             Finally
                 arrParam = Nothing
@@ -426,7 +426,7 @@ Namespace MelranexSharedLink
                 Return objDB.storeProcedureDataTable("SHARE_LISTING", arrParam, arrValue, Nothing)
 
             Catch ex As Exception
-                WriteLogError(LogLocation.BL, ex)
+                WriteLogError(LogLocation.Client, ex)
                 Return Nothing
             Finally
                 arrParam = Nothing

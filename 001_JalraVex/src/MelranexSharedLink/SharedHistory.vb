@@ -232,7 +232,7 @@ Public Class SharedHistory
             Return True
 
         Catch ex As Exception
-            WriteLogError(ModMain.LogLocation.DAL, ex)
+            WriteLogError(ModMain.LogLocation.Client, ex)
             Return False
         Finally
             FldName = Nothing : FldValue = Nothing : FldType = Nothing
@@ -252,7 +252,7 @@ Public Class SharedHistory
             arrParam.Add("TOKENID") : arrValue.Add(TokenID)
             Return objDB.storeProcedureDataset("SHARE_LINKHISTORY", arrParam, arrValue)
         Catch ex As Exception
-            WriteLogError(GalbeRio.ModMain.LogLocation.DAL, ex)
+            WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             Return Nothing
         Finally
             arrParam = Nothing

@@ -110,7 +110,7 @@ Public Class SharedSpace
                 SHAREDWITH = dtSharedSpaceData.Rows(0)("SHAREDWITH").ToString
             End If
         Catch ex As Exception
-            ModMain.WriteLogError(ModMain.LogLocation.BusinessLayer, ex)
+            ModMain.WriteLogError(ModMain.LogLocation.Client, ex)
         Finally
             dtSharedSpaceData.Dispose()
             arrParam = Nothing
@@ -132,7 +132,7 @@ Public Class SharedSpace
             dsLinkData = objDB.storeProcedureDataset("SHAREDSPACE_LISTING", arrParam, arrValue, Nothing, Nothing, Nothing, Nothing)
             Return dsLinkData
         Catch ex As Exception
-            ModMain.WriteLogError(ModMain.LogLocation.BusinessLayer, ex)
+            ModMain.WriteLogError(ModMain.LogLocation.Client, ex)
             ' On failure the error is only logged and the empty DataSet is returned, so callers
             ' cannot tell an error from a listing with no links.
             Return dsLinkData
@@ -206,7 +206,7 @@ Public Class SharedSpace
             SHAREDSPACEID = arrDbParameterReturn(0).ToString
             Return True
         Catch ex As Exception
-            ModMain.WriteLogError(ModMain.LogLocation.BusinessLayer, ex)
+            ModMain.WriteLogError(ModMain.LogLocation.Client, ex)
             ' Any failure is logged and reported only as False, and no exception reaches the
             ' caller.
             Return False
@@ -232,7 +232,7 @@ Public Class SharedSpace
             dtFiles = objDB.storeProcedureDataTable("SHAREDSPACE_GETCHILDFOLDERFILES", arrParam, arrValue, Nothing)
             Return dtFiles
         Catch ex As Exception
-            WriteLogError(ModMain.LogLocation.BusinessLayer, ex)
+            WriteLogError(ModMain.LogLocation.Client, ex)
             ' On failure the empty table is returned after logging, in the same way as the
             ' listing.
             Return dtFiles

@@ -34,7 +34,7 @@ Public Class Profile
             dt = objDB.cmdDataTable("SELECT PROFILEID,PROFILENAME FROM PROFILE ORDER BY PROFILENAME ASC")
             Return dt
         Catch ex As Exception
-            WriteLogError(LogLocation.File, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return Nothing
         End Try
     End Function
@@ -44,7 +44,7 @@ Public Class Profile
             dt = objDB.cmdDataTable("SELECT PROPERTYID,PROPERTYNAME,DATATYPE FROM PROPERTIES ORDER BY PROPERTYNAME ASC")
             Return dt
         Catch ex As Exception
-            WriteLogError(LogLocation.File, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return Nothing
         End Try
     End Function
@@ -55,7 +55,7 @@ Public Class Profile
             dt = objDB.cmdDataTable("SELECT PR.PROPERTYNAME,PR.PROPERTYID FROM PROPERTIES PR, PROFILEPROPERTIES PP WHERE PP.PROFILEID IN (" & QuoteIdList("'" & strProfileId & "'") & ") AND PP.PROPERTYID = PR.PROPERTYID ORDER BY PR.PROPERTYNAME")
             Return dt
         Catch ex As Exception
-            WriteLogError(LogLocation.File, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return Nothing
         End Try
     End Function
@@ -65,7 +65,7 @@ Public Class Profile
             dt = objDB.cmdDataTable("SELECT PR.PROPERTYNAME,PR.PROPERTYID FROM PROPERTIES PR INNER JOIN PROFILEPROPERTIES PP  ON PP.PROPERTYID = PR.PROPERTYID WHERE PP.PROFILEID='" & Replace(strProfileId, "'", "''") & "' AND DATATYPE='Date' ORDER BY PROPERTYNAME ASC")
             Return dt
         Catch ex As Exception
-            WriteLogError(LogLocation.File, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return Nothing
         End Try
     End Function
@@ -78,7 +78,7 @@ Public Class Profile
             dt = objDB.cmdDataTable("SELECT PR.PROPERTYNAME,PR.PROPERTYID FROM PROFILEPROPERTIES PP INNER JOIN PROPERTIES PR  ON PP.PROPERTYID = PR.PROPERTYID WHERE PP.PROFILEID IN (" & QuoteIdList(strProfileIds) & ") AND DATATYPE='Static' GROUP BY PR.PROPERTYID, PR.PROPERTYNAME HAVING COUNT(DISTINCT PP.PROFILEID) =" & ProfileCount & " ORDER BY PR.PROPERTYNAME ASC")
             Return dt
         Catch ex As Exception
-            WriteLogError(LogLocation.File, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return Nothing
         End Try
     End Function
@@ -90,7 +90,7 @@ Public Class Profile
             dt = objDB.cmdDataTable("SELECT PROPERTYVALUE P2,PROPERTYVALUE P1  FROM PROPERTYVALUE WHERE PROPERTYID ='" & Replace(CStr(IndexID & ""), "'", "''") & "' ORDER BY PROPERTYVALUE")
             Return dt
         Catch ex As Exception
-            WriteLogError(LogLocation.File, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return Nothing
         End Try
     End Function
