@@ -161,6 +161,7 @@ namespace DevExpress.XtraBars
         public bool DisableClose { get; set; }
         public bool DisableCustomization { get; set; }
         public bool DrawBorder { get; set; } = true;
+        public bool RotateWhenVertical { get; set; } = true;
     }
 
     public class Bar : Component, ILinksOwner
@@ -178,6 +179,7 @@ namespace DevExpress.XtraBars
         public BarDockStyle DockStyle { get => dock; set { dock = value; Manager?.Relayout(); } }
         BarDockStyle dock = BarDockStyle.Top;
         public Size FloatSize { get; set; }
+        public Point FloatLocation { get; set; }
         public BarOptions OptionsBar { get; } = new BarOptions();
         public BarItemLinkCollection ItemLinks { get; }
         public LinksInfo LinksPersistInfo { get; }

@@ -8,8 +8,19 @@ using System.Windows.Forms;
 
 namespace DevExpress.Utils
 {
-    [Serializable]
-    public class ImageCollectionStreamer { }
+    // Form resources store an image collection's stream as its image count; it gives that many blank images.
+    [Serializable, TypeConverter(typeof(ImageCollectionStreamerConverter))]
+    public class ImageCollectionStreamer
+    {
+        public ImageCollectionStreamer(int count) { Count = count; }
+        public int Count { get; }
+    }
+    public class ImageCollectionStreamerConverter : TypeConverter
+    {
+        public override bool CanConvertFrom(ITypeDescriptorContext context, Type sourceType) => sourceType == typeof(string) || base.CanConvertFrom(context, sourceType);
+        public override object ConvertFrom(ITypeDescriptorContext context, System.Globalization.CultureInfo culture, object value) =>
+            value is string s ? new ImageCollectionStreamer(int.Parse(s.Trim(), System.Globalization.CultureInfo.InvariantCulture)) : base.ConvertFrom(context, culture, value);
+    }
 
     public class ImageCollection : Component, ISupportInitialize
     {
@@ -17,7 +28,12 @@ namespace DevExpress.Utils
         public ImageCollection() { Images = new Images(list); }
         public ImageCollection(IContainer container) : this() { container?.Add(this); }
         public Images Images { get; }
-        public ImageCollectionStreamer ImageStream { get; set; }
+        ImageCollectionStreamer stream;
+        public ImageCollectionStreamer ImageStream
+        {
+            get => stream;
+            set { stream = value; list.Images.Clear(); for (int i = 0; i < (value?.Count ?? 0); i++) list.Images.Add(new Bitmap(list.ImageSize.Width, list.ImageSize.Height)); }
+        }
         public Size ImageSize { get => list.ImageSize; set => list.ImageSize = value; }
         public Color TransparentColor { get => list.TransparentColor; set => list.TransparentColor = value; }
         public void InsertGalleryImage(string name, string path, Image image, int index) => Images.Add(image ?? new Bitmap(16, 16), name);

@@ -24,10 +24,18 @@ namespace DevExpress.XtraEditors
 
     public class XtraForm : Form
     {
-        public XtraForm() { Look.Bind(this, Appearance); }
+        public XtraForm() { Look.Bind(this, Appearance); IconOptions = new FormIconOptions(this); }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public ScaleDPIInfo ScaleDPI => new ScaleDPIInfo(this);
+        public FormIconOptions IconOptions { get; }
+    }
+    public class FormIconOptions
+    {
+        readonly Form form;
+        internal FormIconOptions(Form form) { this.form = form; }
+        public Icon Icon { get => form.Icon; set => form.Icon = value; }
+        public bool ShowIcon { get => form.ShowIcon; set => form.ShowIcon = value; }
     }
     public class ScaleDPIInfo
     {

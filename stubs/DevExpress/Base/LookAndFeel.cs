@@ -27,6 +27,11 @@ namespace DevExpress.LookAndFeel
         }
     }
 
+    public static class LookAndFeelHelper
+    {
+        public static void ForceDefaultLookAndFeelChanged() { foreach (System.Windows.Forms.Form f in System.Windows.Forms.Application.OpenForms) f.Invalidate(true); }
+    }
+
     public class DefaultLookAndFeel : Component
     {
         public DefaultLookAndFeel() { }

@@ -23,6 +23,11 @@ namespace DevExpress.Utils.Drawing
         public void DrawString(string s, Font font, Brush brush, RectangleF r, StringFormatInfo format) => Graphics.DrawString(s, font, brush, r, format?.Value);
     }
 
+    public class DXPaintEventArgs : PaintEventArgs
+    {
+        public DXPaintEventArgs(Graphics graphics, Rectangle clipRect) : base(graphics, clipRect) { }
+    }
+
     public class XtraBufferedGraphics : IDisposable
     {
         readonly BufferedGraphics buffer;
@@ -223,5 +228,19 @@ namespace DevExpress.XtraEditors.ViewInfo
     {
         public BaseEditViewInfo(DevExpress.XtraEditors.BaseEdit owner) : this(owner.Properties) { OwnerEdit = owner; }
         public DevExpress.XtraEditors.BaseEdit OwnerEdit { get; }
+    }
+}
+
+namespace DevExpress.XtraLayout
+{
+    public interface ILayoutControl { Painting.LayoutPaintStyle PaintStyle { get; } }
+}
+
+namespace DevExpress.XtraLayout.Painting
+{
+    public class BaseLayoutItemPainter : DevExpress.Utils.Drawing.BorderPainter { }
+    public class LayoutPaintStyle
+    {
+        public BaseLayoutItemPainter GetPainter(object item) => new BaseLayoutItemPainter();
     }
 }

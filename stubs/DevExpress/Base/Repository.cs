@@ -348,7 +348,7 @@ namespace DevExpress.XtraEditors.Repository
         public PictureSizeMode SizeMode { get; set; }
         public bool ShowMenu { get; set; } = true;
         public CameraMenuItemVisibility ShowCameraMenuItem { get; set; }
-        public bool ShowZoomSubMenu { get; set; }
+        public DefaultBoolean ShowZoomSubMenu { get; set; }
         public float ZoomAccelerationFactor { get; set; } = 1;
         public int CustomHeight { get; set; }
         public Padding Padding { get; set; }

@@ -71,10 +71,13 @@ namespace DevExpress.XtraPrinting
         static string Csv(string v) { return v.IndexOfAny(new[] { ',', '"', '\n', ';' }) >= 0 ? "\"" + v.Replace("\"", "\"\"") + "\"" : v; }
     }
 
-    public class PrintingSystem : PrintingSystemBase
+    public class PrintingSystem : PrintingSystemBase, ISupportInitialize
     {
         PrintPreviewFormEx preview;
         public PrintingSystem() { }
+        public PrintingSystem(IContainer container) { container?.Add(this); }
+        public void BeginInit() { }
+        public void EndInit() { }
         public PrintPreviewFormEx PreviewFormEx { get { if (preview == null || preview.IsDisposed) preview = new PrintPreviewFormEx(this); return preview; } }
     }
 

@@ -14,7 +14,7 @@ namespace DevExpress.XtraGrid.Views.Grid
 {
     public enum DrawFocusRectStyle { Default, None, CellFocus, RowFocus, RowFullFocus }
     public enum GridEditingMode { Default, Inplace, EditForm, EditFormInplace, EditFormInplaceHideCurrentRow }
-    public enum GridRowCellState { Default = 0, Focused = 1, Selected = 2, FocusedCell = 4, GridFocused = 8, FocusedAndGridFocused = 9, Dirty = 16 }
+    public class CustomFilterDialogEventArgs : HandledEventArgs { }
 
     public class GridOptionsView
     {
@@ -389,6 +389,11 @@ namespace DevExpress.XtraGrid.Views.Grid.Drawing
         public new GridView View => (GridView)base.View;
         protected virtual void DrawRowCell(GridViewDrawArgs e, ViewInfo.GridCellInfo cell) { }
     }
+}
+
+namespace DevExpress.XtraGrid.Views.Base
+{
+    public enum GridRowCellState { Default = 0, Focused = 1, Selected = 2, FocusedCell = 4, GridFocused = 8, FocusedAndGridFocused = 9, Dirty = 16 }
 }
 
 namespace DevExpress.XtraGrid.Views.Base.ViewInfo

@@ -121,7 +121,7 @@ namespace DevExpress.XtraTreeList
         public void CloseEditor() { }
         public void ShowEditor() { }
         public void HideEditor() { }
-        public void MoveFirst() { if (Nodes.Count > 0) FocusedNode = Nodes[0]; }
+        public TreeListNode MoveFirst() { if (Nodes.Count > 0) FocusedNode = Nodes[0]; return FocusedNode; }
         public void MoveNext() { var n = FocusedNode?.TN.NextVisibleNode; if (n != null) FocusedNode = Wrap(n); }
         public TreeListNode FocusedNode
         {

@@ -122,6 +122,7 @@ namespace DevExpress.XtraGrid.Views.Base
                 else if (e.KeyCode == Keys.Enter || e.KeyCode == Keys.Tab) { CloseInplace(true); d.Focus(); e.Handled = true; }
             };
             d.Controls.Add(ed); ed.Focus();
+            ShownEditor?.Invoke(this, EventArgs.Empty);
         }
         internal void CloseInplace(bool post)
         {
@@ -222,7 +223,10 @@ namespace DevExpress.XtraGrid.Views.Base
         public event CellValueChangedEventHandler CellValueChanged, CellValueChanging;
         public event ColumnEventHandler ColumnWidthChanged;
         public event CancelEventHandler ShowingEditor;
+        public event EventHandler ShownEditor;
         public event ValidateRowEventHandler ValidateRow;
+        public event InvalidRowExceptionEventHandler InvalidRowException;
+        public event RowFilterEventHandler CustomRowFilter;
         internal void RaiseCellValueChanged(CellValueChangedEventArgs e) => CellValueChanged?.Invoke(this, e);
         internal void CheckFocus()
         {
@@ -328,6 +332,7 @@ namespace DevExpress.XtraGrid.Views.Base
             };
             d.CellClick += (s, e) => { if (GridControl?.MainViewCore == this && e.RowIndex >= 0 && e.ColumnIndex >= 0 && !d.ReadOnly && !d.Columns[e.ColumnIndex].ReadOnly && !(d.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn)) d.BeginEdit(true); };
             d.CurrentCellChanged += (s, e) => { if (editor != null) CloseInplace(true); };
+            d.EditingControlShowing += (s, e) => { if (GridControl?.MainViewCore == this) ShownEditor?.Invoke(this, EventArgs.Empty); };
             d.Scroll += (s, e) => { if (editor != null) CloseInplace(true); };
             d.MouseDown += (s, e) => { if (editor != null) CloseInplace(true); };
             d.CellValueChanged += (s, e) =>
@@ -359,7 +364,19 @@ namespace DevExpress.XtraGrid.Views.Base
             {
                 if (GridControl?.MainViewCore != this || ValidateRow == null || e.RowIndex >= d.Rows.Count || !d.IsCurrentRowDirty) return;
                 var v = new ValidateRowEventArgs(e.RowIndex, GetRow(e.RowIndex)); ValidateRow(this, v);
-                if (!v.Valid) e.Cancel = true;
+                if (v.Valid) return;
+                var x = new InvalidRowExceptionEventArgs(e.RowIndex, v.Row, v.ErrorText); InvalidRowException?.Invoke(this, x);
+                if (x.ExceptionMode == DevExpress.XtraEditors.Controls.ExceptionMode.ThrowException) throw new InvalidOperationException(x.ErrorText);
+                if (x.ExceptionMode == DevExpress.XtraEditors.Controls.ExceptionMode.DisplayError) MessageBox.Show(d, x.ErrorText, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                if (x.ExceptionMode == DevExpress.XtraEditors.Controls.ExceptionMode.Ignore) d.CancelEdit(); else e.Cancel = true;
+            };
+            d.DataBindingComplete += (s, e) =>
+            {
+                if (GridControl?.MainViewCore != this || CustomRowFilter == null) return;
+                var hide = d.Rows.Cast<DataGridViewRow>().Where(r => { var f = new RowFilterEventArgs(GetDataSourceRowIndex(r.Index), true); CustomRowFilter(this, f); return f.Handled && !f.Visible; }).ToList();
+                if (hide.Count == 0) return;
+                try { d.CurrentCell = null; foreach (var r in hide) r.Visible = false; } catch (InvalidOperationException) { }
+                var first = d.Rows.Cast<DataGridViewRow>().FirstOrDefault(r => r.Visible); if (first != null) FocusedRowHandle = first.Index;
             };
             d.ColumnWidthChanged += (s, e) => { if (GridControl?.MainViewCore == this && !GridControl.Binding) { var c = Columns.ForDgv(e.Column); if (c != null) { c.width = e.Column.Width; ColumnWidthChanged?.Invoke(this, new ColumnEventArgs(c)); } } };
             d.CellFormatting += (s, e) =>
