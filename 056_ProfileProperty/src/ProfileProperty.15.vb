@@ -12,9 +12,6 @@ Imports DevExpress.XtraEditors.Controls
 
 Partial Public Class ProfileProperty
     Inherits System.Windows.Forms.UserControl
-    'userId
-    Public Property strUserID As String
-    Public Property ConString As String
     ' Defined Variable to get Email data
     'Orginal function of this is to check Profile is Live or not
     'purpose of this is to change the binding of Profile table when the user selects different property value
@@ -318,7 +315,7 @@ Partial Public Class ProfileProperty
             End If
         End Try
     End Sub
-    Private Sub gvProfile_CellValueChanged(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Base.CellValueChangedEventArgs)
+    Private Sub gvProfile_CellValueChanged(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Base.CellValueChangedEventArgs) Handles gvProfile.CellValueChanged
         Try
             If Not e.Value.ToString = "" Then
                 If e.Value.ToString.Length <= 255 Then
@@ -343,7 +340,7 @@ Partial Public Class ProfileProperty
         End Try
     End Sub
 
-    Private Sub gvProfile_CustomColumnDisplayText(ByVal sender As System.Object, ByVal e As DevExpress.XtraGrid.Views.Base.CustomColumnDisplayTextEventArgs)
+    Private Sub gvProfile_CustomColumnDisplayText(ByVal sender As System.Object, ByVal e As DevExpress.XtraGrid.Views.Base.CustomColumnDisplayTextEventArgs) Handles gvProfile.CustomColumnDisplayText
         Dim strprofdatatype As String
         Try
             If e.Column Is gvProfile.Columns("PROPERTYVALUE") Then
@@ -382,7 +379,7 @@ Partial Public Class ProfileProperty
     ''If valdiation of column fails, 'EasyView.EditorGridLookUpEdit.ValidateEditor' event in 'gcProfile_Propery' gets fired.
     ''But gvProfile_FocusedRowChanged event also gets fired when the message box is shown. For this 'blnValidationFailed' is added
     ''And the error message is displayed again when the user clicks on the column even if validation is failed.
-    Private Sub gvProfile_FocusedRowChanged(ByVal sender As System.Object, ByVal e As DevExpress.XtraGrid.Views.Base.FocusedRowChangedEventArgs)
+    Private Sub gvProfile_FocusedRowChanged(ByVal sender As System.Object, ByVal e As DevExpress.XtraGrid.Views.Base.FocusedRowChangedEventArgs) Handles gvProfile.FocusedRowChanged
         Try
             ' The editor opens on its own only in PROPERTYVALUE, not on row handle 0, when editing
             ' is allowed and not right after a failed validation.

@@ -14,7 +14,7 @@ Partial Public Class ProfileProperty
     ''' default editor. A USERGROUP row gets a lookup, and a NUMERIC row with NUMERIC_MASK gets a
     ''' spin edit.
     ''' </summary>
-    Private Sub gvProfile_CustomRowCellEdit(sender As Object, e As CustomRowCellEditEventArgs)
+    Private Sub gvProfile_CustomRowCellEdit(sender As Object, e As CustomRowCellEditEventArgs) Handles gvProfile.CustomRowCellEdit
         Try
 
             Dim view As DevExpress.XtraGrid.Views.Grid.GridView = CType(sender, GridView)

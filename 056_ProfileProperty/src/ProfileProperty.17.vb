@@ -33,7 +33,7 @@ Partial Public Class ProfileProperty
                 If row("DEPENDENTON").ToString().Contains(strpropid) And Not arrpropfilled_live.Contains(strpropid) Then
                     Dim arr As String() = row("DEPENDENTON").ToString().Split(",")
                     Dim strQuery As String = row("QUERY")
-                    For Each str In arr
+                    For Each str As String In arr
                         If str = strpropid And strproval IsNot "" Then
                             Dim rpstrval As String = strproval ' added for case when paranted property value is containing single inverted comma.
                             strQuery = strQuery.Replace("{" & str & "}", rpstrval.Replace("'", "''"))

@@ -27,7 +27,7 @@ Partial Public Class ProfileProperty
                     Dim arr() As String = dr_ext("DEPENDENTON").ToString.Split(",")
 
                     Dim strde As String = dr_ext("QUERY")
-                    For Each str In arr
+                    For Each str As String In arr
                         If str = STRPROPID And proval IsNot "" Then
                             Dim val As String = proval
                             strde = strde.Replace("{" & str & "}", val.Replace("'", "''"))

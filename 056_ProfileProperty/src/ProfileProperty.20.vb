@@ -224,7 +224,7 @@ Partial Public Class ProfileProperty
     Private Sub ProfileProperties_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
     End Sub
 
-    Private Sub gvProfile_CustomDrawCell(sender As Object, e As RowCellCustomDrawEventArgs)
+    Private Sub gvProfile_CustomDrawCell(sender As Object, e As RowCellCustomDrawEventArgs) Handles gvProfile.CustomDrawCell
         Try
             If e.Column.Name = "colPROPERTYNAME" Then
 
@@ -257,7 +257,7 @@ Partial Public Class ProfileProperty
         End Try
     End Sub
 
-    Private Sub gdProfile_DoubleClick(sender As Object, e As EventArgs)
+    Private Sub gdProfile_DoubleClick(sender As Object, e As EventArgs) Handles gdProfile.DoubleClick
         Dim info As New GridHitInfo
         Try
             ' Right double-clicks and link files never open the edit dialog.
@@ -318,7 +318,7 @@ Partial Public Class ProfileProperty
     Private Sub gdProfile_MouseMove(sender As Object, e As MouseEventArgs)
     End Sub
 
-    Private Sub gvProfile_MouseMove(sender As Object, e As MouseEventArgs)
+    Private Sub gvProfile_MouseMove(sender As Object, e As MouseEventArgs) Handles gvProfile.MouseMove
         Try
             Dim view As GridView = CType(sender, GridView)
             If view Is Nothing Then Return
@@ -343,7 +343,7 @@ Partial Public Class ProfileProperty
         End Try
     End Sub
 
-    Private Sub gvProfile_GotFocus(sender As Object, e As EventArgs)
+    Private Sub gvProfile_GotFocus(sender As Object, e As EventArgs) Handles gvProfile.GotFocus
         Try
             RaiseEvent gotfocus_profile(Me)
             ' When editing is allowed, the cell editor opens as soon as the grid gets focus,
@@ -358,7 +358,7 @@ Partial Public Class ProfileProperty
             End If
         End Try
     End Sub
-    Private Sub cmdCreateProfile_Click(sender As Object, e As EventArgs)
+    Private Sub cmdCreateProfile_Click(sender As Object, e As EventArgs) Handles cmdCreateProfile.Click
         Try
             RaiseEvent CreateProfile_linkClicked(sender, e)
         Catch ex As Exception
@@ -369,7 +369,7 @@ Partial Public Class ProfileProperty
         End Try
 
     End Sub
-    Private Sub gvProfile_MouseUp(sender As Object, e As MouseEventArgs)
+    Private Sub gvProfile_MouseUp(sender As Object, e As MouseEventArgs) Handles gvProfile.MouseUp
         Try
             RaiseEvent gridprofile_mouseup(sender, e)
         Catch ex As Exception
@@ -380,7 +380,7 @@ Partial Public Class ProfileProperty
         End Try
     End Sub
 
-    Private Sub gvProfile_KeyUp(sender As Object, e As KeyEventArgs)
+    Private Sub gvProfile_KeyUp(sender As Object, e As KeyEventArgs) Handles gvProfile.KeyUp
         Try
             RaiseEvent gridProfile_KeyUp(sender, e)
         Catch ex As Exception

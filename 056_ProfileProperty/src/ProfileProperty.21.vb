@@ -196,7 +196,7 @@ Partial Public Class ProfileProperty
         End Try
 
     End Function
-    Private Sub gvProfile_ValidateRow(ByVal sender As Object, ByVal e As ValidateRowEventArgs)
+    Private Sub gvProfile_ValidateRow(ByVal sender As Object, ByVal e As ValidateRowEventArgs) Handles gvProfile.ValidateRow
         Try
             ' Rows without a mask are not validated at all. An empty value is always valid.
             If gvProfile.GetRowCellValue(gvProfile.FocusedRowHandle, "MASKID") IsNot DBNull.Value Then

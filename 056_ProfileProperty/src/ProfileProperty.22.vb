@@ -20,7 +20,6 @@ Imports GalbeRio.ModMain
 Partial Public Class ProfileProperty
     Inherits System.Windows.Forms.UserControl
 #Region "Members"
-    Public Property strUserID As String
 #End Region
 
     Private Sub gvlookup_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
@@ -165,7 +164,7 @@ Partial Public Class ProfileProperty
         End Try
     End Function
 
-    Private Sub gvProfile_InvalidRowException(ByVal sender As Object, ByVal e As InvalidRowExceptionEventArgs)
+    Private Sub gvProfile_InvalidRowException(ByVal sender As Object, ByVal e As InvalidRowExceptionEventArgs) Handles gvProfile.InvalidRowException
         ' Suppresses the grid's own invalid-row message box.
         e.ExceptionMode = DevExpress.XtraEditors.Controls.ExceptionMode.NoAction
     End Sub
@@ -258,7 +257,7 @@ Partial Public Class ProfileProperty
         End Try
     End Sub
 
-    Private Sub gvProfile_CustomRowFilter(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Base.RowFilterEventArgs)
+    Private Sub gvProfile_CustomRowFilter(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Base.RowFilterEventArgs) Handles gvProfile.CustomRowFilter
         Try
             ' With the flag off, all rows fall through to the grid's normal filtering.
             If _ShowOnlyMandatoryRows = False Then Return
@@ -378,7 +377,7 @@ Partial Public Class ProfileProperty
     ''' Saves the grid's filled-in values as a favourite through META_SETDATA. Nothing is saved when
     ''' every PROPERTYVALUE is blank.
     ''' </summary>
-    Private Sub hypFav_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub hypFav_Click(ByVal sender As Object, ByVal e As EventArgs) Handles HyplblFav.Click
         Try
             Dim empty As Boolean = True
             For i As Integer = 0 To Me.gvProfile.RowCount - 1

@@ -306,7 +306,7 @@ Partial Public Class ProfileProperty
 
     End Sub
 
-    Private Sub btnShowFav_Click(sender As Object, e As EventArgs)
+    Private Sub btnShowFav_Click(sender As Object, e As EventArgs) Handles btnShowFav.Click
 
         Try
             Dim objfrmFillMetadata As New frmFillMetadata(strUserID, ObjDB)
@@ -336,7 +336,7 @@ Partial Public Class ProfileProperty
             ' A form shown with ShowDialog is not disposed when it closes.
             objfrmFillMetadata.Dispose()
         Catch ex As Exception
-            WriteLogError(LogLocation.All, ex)
+            WriteLogError(LogLocation.Client, ex)
         End Try
 
     End Sub
@@ -387,7 +387,7 @@ Partial Public Class ProfileProperty
             End If
 
         Catch ex As Exception
-            WriteLogError(LogLocation.All, ex)
+            WriteLogError(LogLocation.Client, ex)
         End Try
 
     End Function

@@ -39,7 +39,7 @@ Partial Public Class ProfileProperty
                           Where Object.Equals(n("DOCID"), srcdocid)
 
             If propscopy.Count > 0 Then
-                For Each row In propscopy
+                For Each row In propscopy.ToList()
                     Dim rowinsert = dsFl_Prof.Tables("PROPERTIES").NewRow
                     rowinsert("DOCID") = destDocid
                     rowinsert("PROPERTYID") = row("PROPERTYID").ToString

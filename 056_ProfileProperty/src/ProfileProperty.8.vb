@@ -20,9 +20,6 @@ Partial Public Class ProfileProperty
     Inherits UserControl
 
 #Region "Variable Section"
-    Public Property AllowEdit As Boolean
-    Private Property replkpedit_static As RepositoryItemCustomGridLookUpEdit
-    Public Property strUserID As String
 #End Region
     ''' <summary>
     ''' Saves the grid's property values and the selected profile for the item in strFlFldrId. It

@@ -30,7 +30,7 @@ Partial Public Class ProfileProperty
     ''' dslkpstatic_Ext. A source is queried only when that table name is missing, except where a
     ''' comment below says otherwise.
     ''' </summary>
-    Private Sub gvProfile_CustomRowCellEditforediting(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Grid.CustomRowCellEditEventArgs)
+    Private Sub gvProfile_CustomRowCellEditforediting(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Grid.CustomRowCellEditEventArgs) Handles gvProfile.CustomRowCellEditForEditing
         Try
             Dim gv As GridView = CType(sender, GridView)
             ' This is the only branch taken when dtExt_prop has no rows, so no property can get

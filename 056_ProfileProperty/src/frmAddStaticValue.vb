@@ -40,7 +40,7 @@ Public Class frmAddStaticValue
     End Sub
 
     Private Sub frmAddStaticValue_Load(sender As Object, e As EventArgs) Handles Me.Load
-        Dim Ic = New Drawing.Icon(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(GetType(ProfileProperty), "AppIcon.ico"))
+        Dim Ic = New System.Drawing.Icon(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(GetType(ProfileProperty), "AppIcon.ico"))
         Me.Icon = Ic
         If OMode = Mode.EDIT Then
             Me.Text = "Edit"

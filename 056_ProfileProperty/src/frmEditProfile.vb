@@ -36,7 +36,7 @@ Public Class frmEditProfile
                 Me.DialogResult = DialogResult.OK
             End If
         Catch ex As Exception
-            WriteLogError(ModMain.LogLocation.Local, ex)
+            WriteLogError(ModMain.LogLocation.Client, ex)
         End Try
     End Sub
 
@@ -49,7 +49,7 @@ Public Class frmEditProfile
             LoadApplicationIcon(Me)
             ShowProfile(FFID)
         Catch ex As Exception
-            WriteLogError(ModMain.LogLocation.Local, ex)
+            WriteLogError(ModMain.LogLocation.Client, ex)
         End Try
     End Sub
     Private Sub ShowProfile(ByVal FileID As String)

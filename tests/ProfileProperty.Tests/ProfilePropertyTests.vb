@@ -1,0 +1,102 @@
+Imports PP = ProfileProperty.ProfileProperty
+
+<Collection("db")>
+Public Class ProfilePropertyTests
+    Public Sub New(fx As SqlServerFixture)
+    End Sub
+
+    ' The grid as its hosts (009, 012, 013) create it: on a form, for user bob, with the indexes of a file loaded.
+    Private Shared Function Open(ByVal fileId As String) As PP
+        Dim f As New Form
+        Dim p As New PP With {.Dock = DockStyle.Fill}
+        f.Controls.Add(p)
+        f.Show()
+        p.clear_lkpProfile("UR0002", SqlServerFixture.ConnectionString)
+        p.GetLookupData(fileId, True)
+        p.AllowEdit = True
+        Application.DoEvents()
+        Return p
+    End Function
+
+    Private Shared Function Values(ByVal p As PP) As String()
+        Return Enumerable.Range(0, p.gvProfile.RowCount).Select(Function(i) p.gvProfile.GetRowCellValue(i, "PROPERTYVALUE").ToString).ToArray
+    End Function
+
+    ' What frmEditProfile shows and keeps when the grid's own double-click opens it.
+    <Fact>
+    Public Sub EditProfileLoadsSavesAndAuditsTheIndexesOfAFile()
+        Dim f As New Global.ProfileProperty.frmEditProfile("FL00000001", SqlServerFixture.ConnectionString, "UR0002", 1.0)
+        f.Show()
+        Application.DoEvents()
+        Dim p As PP = CType(f.Controls.Find("ProfProp", True)(0), PP)
+        Assert.Equal("Invoice", p.lkpProfile.Text)
+        Assert.Equal({"INV-0001", ""}, Values(p))
+        p.gvProfile.SetRowCellValue(1, "PROPERTYVALUE", "Acme")
+        CType(f.Controls.Find("btnOK", True)(0), Button).PerformClick()
+        Assert.Equal(DialogResult.OK, f.DialogResult)
+        Assert.Equal("Acme", SqlServerFixture.Scalar("SELECT PROPERTYVALUE FROM FILEPROPERTIES WHERE FILEID='FL00000001' AND PROPERTYID='PR0002'"))
+        Assert.Contains("Customer", CStr(SqlServerFixture.Scalar("SELECT REMARKS FROM AUDITEVENT WHERE FILEID='FL00000001' AND EVENT=12")))
+        f.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub RefusesToSaveARequiredIndexLeftEmpty()
+        Dim p As PP = Open("FL00000002")
+        p.gvProfile.SetRowCellValue(0, "PROPERTYVALUE", "")
+        Using b As New Boxes
+            Assert.False(p.save_Property())
+            Assert.Equal({Boxes.Res("Err_ReqFld")}, b.Texts)
+        End Using
+        Assert.Equal("INV-0002", SqlServerFixture.Scalar("SELECT PROPERTYVALUE FROM FILEPROPERTIES WHERE FILEID='FL00000002'"))
+    End Sub
+
+    <Fact>
+    Public Sub RefusesAValueThatFailsItsMaskOrIsNotUnique()
+        Dim p As PP = Open("FL00000002")
+        p.gvProfile.SetRowCellValue(0, "PROPERTYVALUE", "12")
+        Using b As New Boxes
+            Assert.False(p.save_Property())
+            p.gvProfile.SetRowCellValue(0, "PROPERTYVALUE", "INV-0001")
+            Assert.False(p.save_Property())
+            Assert.Equal({"For Number Correct format is:INV-0000", Boxes.Res("Err_Uniqueval")}, b.Texts)
+        End Using
+        Assert.Equal("INV-0002", SqlServerFixture.Scalar("SELECT PROPERTYVALUE FROM FILEPROPERTIES WHERE FILEID='FL00000002'"))
+    End Sub
+
+    ' A dynamic index takes its value from tags such as the user name and today's date.
+    <Fact>
+    Public Sub FillsADynamicIndexFromItsTags()
+        Dim p As PP = Open("FL00000002")
+        Assert.Equal("bob-" & Now.ToString("yyyy"), p.EVALUATE_DYNAMIC_INDEX(Boxes.Res("Dynamic_username") & "-" & Boxes.Res("DateFormat_YYYY"), "Text"))
+    End Sub
+
+    ' The host keeps the values of a filed document as a recent entry and later hands it back as a favourite.
+    <Fact>
+    Public Sub KeepsRecentIndexValuesAndFillsThemInAgain()
+        Dim p As PP = Open("FL00000002")
+        p.SaveToRecentList(p.dtProp)
+        Dim actual As String = CStr(SqlServerFixture.Scalar("SELECT ACTUALVALUE FROM METADATA WHERE USERID='UR0002' AND FILLINGTYPE=1"))
+        Assert.Equal("PR0001♠INV-0002♣PR0002♠", actual)
+        Dim q As PP = Open("FL00000001")
+        Dim fav As New DataTable
+        fav.Columns.Add("ACTUALVALUE")
+        fav.Columns.Add("PROFILEID")
+        fav.Rows.Add(actual, "PF0002")
+        q.Favorites = fav
+        Assert.Equal({"INV-0002", ""}, Values(q))
+    End Sub
+
+    ' The import dialog (009) keeps the indexes of each document it files and copies them to the next one.
+    <Fact>
+    Public Sub CopiesTheIndexesOfOneImportedDocumentToAnother()
+        Dim p As PP = Open("FL00000002")
+        p.createDSFl_prof()
+        Using b As New Boxes
+            p.setFiledetailsprofiledata("/tmp/a.pdf", "a.pdf")
+            p.copyProfiledata("/tmp/a.pdf", "/tmp/b.pdf")
+            Assert.Empty(b.Texts)
+        End Using
+        Dim copied As DataRow() = p.dsFl_Prof.Tables("PROPERTIES").Select("DOCID='/tmp/b.pdf'")
+        Assert.Equal({"INV-0002", ""}, copied.Select(Function(r) r("PROPERTYVALUE").ToString).ToArray)
+    End Sub
+End Class
