@@ -200,7 +200,7 @@ Public Class dvEmailReader
 
                     Me.txtFrom.Text = msg.GetEmailSender(False, False)
                     Me.txtTo.Text = msg.GetEmailRecipients(MsgReader.Outlook.RecipientType.[To], False, False)
-                    Me.txtSent.Text = msg.SentOn.Value
+                    Me.txtSent.Text = msg.SentOn.Value.LocalDateTime
                     Me.txtCc.Text = msg.GetEmailRecipients(MsgReader.Outlook.RecipientType.Cc, False, False)
                     Me.txtSubject.Text = msg.Subject
                     Dim strBodyHtml As String = msg.BodyHtml
@@ -256,7 +256,7 @@ Public Class dvEmailReader
                         If emlOb.Headers.From IsNot Nothing Then
                             Me.txtFrom.Text = emlOb.Headers.From.Raw
                         End If
-                        Me.txtSent.Text = emlOb.Headers.DateSent
+                        Me.txtSent.Text = emlOb.Headers.DateSent.LocalDateTime
                         Me.txtSubject.Text = emlOb.Headers.Subject
                     End If
                     For intloop As Int16 = 0 To emlOb.Attachments.Count - 1
