@@ -464,6 +464,19 @@ namespace DevExpress.XtraEditors
             ice.NewValue = item.CheckState;
         }
         public new event DevExpress.XtraEditors.Controls.ItemCheckEventHandler ItemCheck;
+        public new event ListBoxDrawItemEventHandler DrawItem;
+        protected override void OnDrawItem(DrawItemEventArgs e)
+        {
+            if (DrawItem != null && e.Index >= 0 && e.Index < Items.Count)
+            {
+                var a = new AppearanceObject { ForeColor = e.ForeColor, BackColor = e.BackColor };
+                var args = new ListBoxDrawItemEventArgs(e.Graphics, a, e.Bounds, Items[e.Index], e.Index, e.State);
+                DrawItem(this, args);
+                if (args.Handled) return;
+                e = new DrawItemEventArgs(e.Graphics, e.Font, e.Bounds, e.Index, e.State, a.ForeColor, a.BackColor);
+            }
+            base.OnDrawItem(e);
+        }
     }
 
 }
