@@ -56,6 +56,7 @@ Public Module mainmodule
         All
         Files
         Folders
+        NonSS
     End Enum
     Enum FavoriteSaveMode
         AddToFav

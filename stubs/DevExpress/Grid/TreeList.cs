@@ -139,6 +139,7 @@ namespace DevExpress.XtraTreeList
             if (nodeData is object[] arr) for (int i = 0; i < arr.Length; i++) n.values[i] = arr[i];
             else if (nodeData is DataRow dr) for (int i = 0; i < Columns.Count; i++) { var f = Columns[i].FieldName; if (dr.Table.Columns.Contains(f)) n.values[i] = dr[f]; }
             (parentNode?.Nodes ?? Nodes).AddNode(n);
+            if (SelectedNode == null && parentNode == null && Nodes.Count == 1) FocusedNode = n;
             return n;
         }
         public TreeListNode AppendNode(object nodeData, int parentNodeId) => AppendNode(nodeData, FindNodeByID(parentNodeId));
