@@ -6,6 +6,12 @@ Module Module1
     Public newImage As Icon
     Public objDB As DBOperation.clsSQLDBOperation
     Public controlUseAt As UseAt = UseAt.Client
+    Public checked_scanning As Boolean
+
+    ''' <summary>frmVersion's mode for a new version number (0).</summary>
+    Public Enum inputAccess
+        newVersion = 0
+    End Enum
 
     Public Enum UseAt
         Client = 0

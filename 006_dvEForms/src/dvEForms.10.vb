@@ -66,7 +66,7 @@ Partial Public Class dvEForms
                 End If
                 row = dtChild.NewRow()
                 Dim group As SelecterNavBarGroup = getGroupName(navItem.Item.Name)
-                If group = SelecterNavBarGroup.IndexProperty Then
+                If group = SelecterNavBarGroup.Index Then
                     Dim indexForm As New frmIndexProp(CStr(navItem.Item.Tag), 0, navItem.Caption)
                     ' The dialog gets a copy, so it can check for a duplicate caption without
                     ' touching the live table.
@@ -273,10 +273,10 @@ Partial Public Class dvEForms
                 dtChild.Rows.Add(row)
             End If
         Catch ex As Exception
-            ' Errors are logged only for the Designer and Server uses. show_error decides whether
+            ' Errors are logged only for the Client and Server uses. show_error decides whether
             ' the full exception text is also shown.
-            If ControlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.Designer, ex)
+            If ControlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -290,7 +290,7 @@ Partial Public Class dvEForms
     ''' Makes the focused version in gvVersionNotes current under the number and note entered in
     ''' frmVersion, then raises ControlClosed.
     ''' </summary>
-    Private Sub barMakeCurrentVersion_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub barMakeCurrentVersion_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles barMakeCurrentVersion.ItemClick
         Try
             Dim frm As New frmVersion(inputAccess.newVersion, previousVersionNo, "")
             If frm.ShowDialog() = DialogResult.OK Then
@@ -339,8 +339,8 @@ Partial Public Class dvEForms
                 RaiseEvent ControlClosed()
             End If
         Catch ex As Exception
-            If ControlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.Designer, ex)
+            If ControlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -350,7 +350,7 @@ Partial Public Class dvEForms
         End Try
     End Sub
 
-    Private Sub gvVersionNotes_KeyUp(sender As Object, e As KeyEventArgs)
+    Private Sub gvVersionNotes_KeyUp(sender As Object, e As KeyEventArgs) Handles gvVersionNotes.KeyUp
         Dim info As New GridHitInfo
         Dim grid As GridView = sender
         Try
@@ -366,8 +366,8 @@ Partial Public Class dvEForms
                 End If
             End If
         Catch ex As Exception
-            If ControlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.Designer, ex)
+            If ControlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -377,7 +377,7 @@ Partial Public Class dvEForms
         End Try
     End Sub
 
-    Private Sub gvVersionNotes_MouseUp(sender As Object, e As MouseEventArgs)
+    Private Sub gvVersionNotes_MouseUp(sender As Object, e As MouseEventArgs) Handles gvVersionNotes.MouseUp
         Dim info As New GridHitInfo
         Dim grid As GridView = sender
         Try
@@ -394,8 +394,8 @@ Partial Public Class dvEForms
                 popUpVersion.ShowPopup(Control.MousePosition)
             End If
         Catch ex As Exception
-            If ControlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.Designer, ex)
+            If ControlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -508,8 +508,8 @@ Partial Public Class dvEForms
             btnDestFolder.SelectionStart = btnDestFolder.Text.Length
 
         Catch ex As Exception
-            If ControlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.Designer, ex)
+            If ControlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -519,7 +519,7 @@ Partial Public Class dvEForms
 
     ''--ENH0040204: open folder  path for SEP operations
 
-    Private Sub drpFolderName_Click(sender As Object, e As EventArgs)
+    Private Sub drpFolderName_Click(sender As Object, e As EventArgs) Handles drpFolderName.Click
         Try
             ' The button's Tag is kept in filefolderName. Only "FOLDER" shows barFolderSep; any
             ' other tag hides it.
@@ -530,8 +530,8 @@ Partial Public Class dvEForms
                 barFolderSep.Visibility = DevExpress.XtraBars.BarItemVisibility.Never
             End If
         Catch ex As Exception
-            If ControlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.Designer, ex)
+            If ControlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -539,7 +539,7 @@ Partial Public Class dvEForms
         End Try
     End Sub
     ''--
-    Private Sub btnEditCategory_Click(sender As Object, e As EventArgs)
+    Private Sub btnEditCategory_Click(sender As Object, e As EventArgs) Handles btnEditCategory.Click
         Try
             ' Editing needs a chosen category, and its EditValue is passed as the key.
             If lkpCategory.Text = "" Then
@@ -556,15 +556,15 @@ Partial Public Class dvEForms
                 lkpCategory.Text = frm.newCategoryName
             End If
         Catch ex As Exception
-            If ControlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.Designer, ex)
+            If ControlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
             If show_error Then MessageBox.Show(ex.ToString)
         End Try
     End Sub
-    Private Sub btnAddCategory_Click(sender As Object, e As EventArgs)
+    Private Sub btnAddCategory_Click(sender As Object, e As EventArgs) Handles btnAddCategory.Click
         Try
             Dim frm As frmCategory
             ' Adding passes -1 in place of a category key.
@@ -574,8 +574,8 @@ Partial Public Class dvEForms
                 lkpCategory.Text = frm.newCategoryName
             End If
         Catch ex As Exception
-            If ControlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.Designer, ex)
+            If ControlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If

@@ -21,10 +21,15 @@ Partial Public Class dvEForms
     Public Enum FormOpenMode
         NewMode = 0
         EditMode = 1
+        ' The names 014's frmEForms uses for the same two modes.
+        NewForm = NewMode
+        EditForm = EditMode
     End Enum
     Public Enum UseAt
         Client
         Server
+        ' 014's Server Manager hosts the designer as Administration: it runs on the server.
+        Administration = Server
     End Enum
 
     Public Enum SelecterNavBarGroup
@@ -65,7 +70,7 @@ Partial Public Class dvEForms
     Public Delegate Sub ControlClosedEventHandler()
     Public Delegate Sub ControlResizedEventHandler(ByVal height As Integer, ByVal width As Integer, ByVal x As Integer, ByVal y As Integer)
 
-    Private Sub btnDeleteCategory_Click(sender As Object, e As EventArgs)
+    Private Sub btnDeleteCategory_Click(sender As Object, e As EventArgs) Handles btnDeleteCategory.Click
         Try
             ' Empty text means no category is picked, so the user gets a warning and nothing
             ' is sent to the database.
@@ -121,7 +126,7 @@ Partial Public Class dvEForms
     ''' Shows the row's HINT field as a tooltip over VALUE cells. Any error here only means no
     ''' tooltip appears.
     ''' </summary>
-    Private Sub tooltipEform_GetActiveObjectInfo(ByVal sender As Object, ByVal e As DevExpress.Utils.ToolTipControllerGetActiveObjectInfoEventArgs)
+    Private Sub tooltipEform_GetActiveObjectInfo(ByVal sender As Object, ByVal e As DevExpress.Utils.ToolTipControllerGetActiveObjectInfoEventArgs) Handles tooltipEform.GetActiveObjectInfo
         Try
             ' The maximum delay keeps the hint on screen for as long as the mouse stays over
             ' the cell.
@@ -141,7 +146,7 @@ Partial Public Class dvEForms
     End Sub
 
 
-    Private Sub picLogo_MouseDown(sender As Object, e As MouseEventArgs)
+    Private Sub picLogo_MouseDown(sender As Object, e As MouseEventArgs) Handles picLogo.MouseDown
         Try
             ' Only the left mouse button opens the file picker.
             If e.Button = MouseButtons.Left Then
@@ -194,7 +199,7 @@ Partial Public Class dvEForms
 
     End Sub
 
-    Private Sub lkpCategory_EditValueChanged(sender As Object, e As EventArgs)
+    Private Sub lkpCategory_EditValueChanged(sender As Object, e As EventArgs) Handles lkpCategory.EditValueChanged
         Try
             If lkpCategory.Text <> "" Then
                 btnEditCategory.Enabled = True
@@ -219,7 +224,7 @@ Partial Public Class dvEForms
     ''' Typing can change Text without changing EditValue, so this handler applies the same
     ''' button rule as EditValueChanged.
     ''' </summary>
-    Private Sub lkpCategory_TextChanged(sender As Object, e As EventArgs)
+    Private Sub lkpCategory_TextChanged(sender As Object, e As EventArgs) Handles lkpCategory.TextChanged
         Try
             If lkpCategory.Text <> "" Then
                 btnEditCategory.Enabled = True

@@ -31,13 +31,13 @@ Partial Public Class dvEForms
             dvAttachTo.ConnectionString = ConnectionString
             dvAttachTo.UserID = UserID
             dvAttachTo.AllowDelete = True
-            dvAttachTo.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Edit
+            dvAttachTo.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
             dvAttachTo.ShowLinkButton = True
 
             DvAttachment1.ConnectionString = ConnectionString
             DvAttachment1.UserID = UserID
             DvAttachment1.AllowDelete = True
-            DvAttachment1.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Edit
+            DvAttachment1.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
             DvAttachment1.ShowLinkButton = True
 
             ''Fill profiles 
@@ -190,7 +190,7 @@ Partial Public Class dvEForms
             GridView3.OptionsView.ShowHorizontalLines = DevExpress.Utils.DefaultBoolean.False
 
             ' A new form starts with no version option, no saved original and a null footer.
-            If _Mode = FormOpenMode.Create Then
+            If _Mode = FormOpenMode.NewMode Then
                 chkCreateNewVersion.Visible = False
                 chkSaveOriginal.Checked = False
                 txtFooter.EditValue = DBNull.Value

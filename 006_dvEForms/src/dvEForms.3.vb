@@ -334,6 +334,8 @@ Partial Public Class dvEForms
         End Get
         Set(ByVal value As UseAt)
             _controlUseAt = value
+            ' The property dialogs log by the module's controlUseAt.
+            Module1.controlUseAt = value
         End Set
     End Property
 #End Region
@@ -387,7 +389,7 @@ Partial Public Class dvEForms
     ''' Rebuilds the insertable property list for the selected profile. It then removes child fields
     ''' that belong to the previously selected profile.
     ''' </summary>
-    Private Sub lkpProfile_EditValueChanged(sender As Object, e As EventArgs)
+    Private Sub lkpProfile_EditValueChanged(sender As Object, e As EventArgs) Handles lkpProfile.EditValueChanged
         Try
             nbInsertProp.ItemLinks.Clear()
             nbiInsertProp2.ItemLinks.Clear()
@@ -489,7 +491,7 @@ Partial Public Class dvEForms
         End Try
     End Sub
 
-    Private Sub nbiDocNotes_LinkClicked(sender As Object, e As DevExpress.XtraNavBar.NavBarLinkEventArgs)
+    Private Sub nbiDocNotes_LinkClicked(sender As Object, e As DevExpress.XtraNavBar.NavBarLinkEventArgs) Handles nbiDocNotes.LinkClicked
         Try
             If blnIsFormOpened Then
                 blnIsFormOpened = False

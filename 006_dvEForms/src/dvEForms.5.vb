@@ -216,7 +216,7 @@ Partial Public Class dvEForms
                 End If
             Next
             Me.txtOrgFileName.Select()
-            If (Mode = FormOpenMode.CREATE) Then
+            If (Mode = FormOpenMode.NewMode) Then
                 ' Option 1 of the save type is enabled only for a Word or Excel template; every
                 ' branch that resets the choice picks option 0.
                 If docSelectType <> "WORD" And docSelectType <> "EXCEL" Then

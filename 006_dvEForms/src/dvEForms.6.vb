@@ -50,12 +50,8 @@ Partial Public Class dvEForms
     Dim previousVersionNo As String = "", previousVersionNotes As String = ""
     Dim counterValue As String = "", counterStartsFrom As String = ""
     'To check if any form is loaded
-    Dim blnIsFormOpened As Boolean = False, i As Integer = 0
+    Dim blnIsFormOpened As Boolean = False
     Dim versionID As String = ""
-
-    Public Sub New()
-        InitializeComponent()
-    End Sub
 
 #Region "Replace Index Value with Actual value"
 
@@ -281,7 +277,7 @@ Partial Public Class dvEForms
                 rpgUserControl.Visible = True
             End If
 
-            If Me.Mode = FormOpenMode.AddNew Then
+            If Me.Mode = FormOpenMode.NewMode Then
                 ' A new form shows the ribbon only once a Word text or an Excel file is loaded and
                 ' there are fields to map.
                 If RichEditControl1.Text = "" And SpreadsheetControl1.Document.Path = "" Then
@@ -337,7 +333,7 @@ Partial Public Class dvEForms
         End Try
     End Sub
 
-    Private Sub txtFormTitle_Click(sender As Object, e As EventArgs)
+    Private Sub txtFormTitle_Click(sender As Object, e As EventArgs) Handles txtFormTitle.Click
         Try
             ' Each click flips between selecting all of the title and clearing the selection.
             ' blnSwitch holds the state between clicks.

@@ -368,9 +368,9 @@ Partial Public Class dvEForms
 
         Catch ex As Exception
             If ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.EventViewer, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.ServerLogFile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
             If show_error = True Then
                 MessageBox.Show(ex.ToString())
@@ -382,7 +382,7 @@ Partial Public Class dvEForms
     ''' <summary>
     ''' A public link disables the second destination option, which prompts for a location.
     ''' </summary>
-    Private Sub chkPublicLink_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkPublicLink_CheckedChanged(sender As Object, e As EventArgs) Handles chkPublicLink.CheckedChanged
         Try
             If chkPublicLink.Checked = True Then
                 rbnSaveDestFolder.Properties.Items(1).Enabled = False
@@ -391,9 +391,9 @@ Partial Public Class dvEForms
             End If
         Catch ex As Exception
             If ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.EventViewer, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.ServerLogFile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
             If show_error = True Then
                 MessageBox.Show(ex.ToString())
@@ -404,7 +404,7 @@ Partial Public Class dvEForms
     ''' <summary>
     ''' The folder button is usable only with the fixed-folder option, index 0.
     ''' </summary>
-    Private Sub rbnSaveDestFolder_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub rbnSaveDestFolder_SelectedIndexChanged(sender As Object, e As EventArgs) Handles rbnSaveDestFolder.SelectedIndexChanged
         Try
             If rbnSaveDestFolder.SelectedIndex = 0 Then
                 btnDestFolder.Enabled = True
@@ -413,9 +413,9 @@ Partial Public Class dvEForms
             End If
         Catch ex As Exception
             If ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.EventViewer, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.ServerLogFile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
             If show_error = True Then
                 MessageBox.Show(ex.ToString())
@@ -460,9 +460,9 @@ Partial Public Class dvEForms
             btnDestFolder.SelectionStart = btnDestFolder.Text.Length
         Catch ex As Exception
             If ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.EventViewer, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.ServerLogFile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
             If show_error = True Then
                 MessageBox.Show(ex.ToString())
@@ -481,7 +481,7 @@ Partial Public Class dvEForms
             End If
             Return False
         Catch ex As Exception
-            WriteLogError(LogLocation.EventViewer, ex)
+            WriteLogError(LogLocation.Client, ex)
             Return False
         End Try
     End Function
@@ -494,9 +494,9 @@ Partial Public Class dvEForms
             tcEForms.SelectedTabPage = tpWordTemplate
         Catch ex As Exception
             If ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.EventViewer, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.ServerLogFile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
             If show_error = True Then
                 MessageBox.Show(ex.ToString())
@@ -509,16 +509,16 @@ Partial Public Class dvEForms
     ''' Replacing the character with Chr(0) discards the key, so these path characters can't be
     ''' typed into the file name.
     ''' </summary>
-    Private Sub txtOrgFileName_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub txtOrgFileName_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtOrgFileName.KeyPress
         Try
             If e.KeyChar = "\" Or e.KeyChar = ":" Or e.KeyChar = "/" Or e.KeyChar = "?" Or e.KeyChar = "*" Or e.KeyChar = "<" Or e.KeyChar = ">" Or e.KeyChar = "|" Then
                 e.KeyChar = Chr(0)
             End If
         Catch ex As Exception
             If ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.EventViewer, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.ServerLogFile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
             If show_error = True Then
                 MessageBox.Show(ex.ToString())
@@ -550,9 +550,9 @@ Partial Public Class dvEForms
             e.Effect = DragDropEffects.Move
         Catch ex As Exception
             If ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.EventViewer, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.ServerLogFile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
             If show_error = True Then
                 MessageBox.Show(ex.ToString())
@@ -583,9 +583,9 @@ Partial Public Class dvEForms
 
         Catch ex As Exception
             If ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.EventViewer, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.ServerLogFile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
             If show_error = True Then
                 MessageBox.Show(ex.ToString())

@@ -188,10 +188,10 @@ Partial Public Class dvEForms
                 dtControls.AcceptChanges()
             End If
         Catch ex As Exception
-            ' Exceptions are swallowed. They are logged only when ControlUseAt is Winapp or
+            ' Exceptions are swallowed. They are logged only when ControlUseAt is Client or
             ' Server, and shown only when show_error is True.
-            If ControlUseAt = UseAt.Winapp Then
-                WriteLogError(LogLocation.WinApp, ex)
+            If ControlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -241,8 +241,8 @@ Partial Public Class dvEForms
             i.dtGrid.Dispose()
             Return sw.ToString()
         Catch ex As Exception
-            If ControlUseAt = UseAt.Winapp Then
-                WriteLogError(LogLocation.WinApp, ex)
+            If ControlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -265,8 +265,8 @@ Partial Public Class dvEForms
             xmlreaderAttach.XmlResolver = Nothing
             Return CType(xsAttach.Deserialize(xmlreaderAttach), DataTable)
         Catch ex As Exception
-            If ControlUseAt = UseAt.Winapp Then
-                WriteLogError(LogLocation.WinApp, ex)
+            If ControlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -292,8 +292,8 @@ Partial Public Class dvEForms
             dt.Dispose()
             Return sw.ToString()
         Catch ex As Exception
-            If ControlUseAt = UseAt.Winapp Then
-                WriteLogError(LogLocation.WinApp, ex)
+            If ControlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -313,8 +313,8 @@ Partial Public Class dvEForms
             xmlreaderAttach.XmlResolver = Nothing
             Return CType(xsAttach.Deserialize(xmlreaderAttach), DataTable)
         Catch ex As Exception
-            If ControlUseAt = UseAt.Winapp Then
-                WriteLogError(LogLocation.WinApp, ex)
+            If ControlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -325,7 +325,7 @@ Partial Public Class dvEForms
         End Try
     End Function
 
-    Private Sub btnClear_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub btnClear_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnClear.Click
         Try
             SpreadsheetControl1.ResetLayout()
             RichEditControl1.ResetText()
@@ -346,8 +346,8 @@ Partial Public Class dvEForms
             End If
             docSelectType = ""
         Catch ex As Exception
-            If ControlUseAt = UseAt.Winapp Then
-                WriteLogError(LogLocation.WinApp, ex)
+            If ControlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -357,7 +357,7 @@ Partial Public Class dvEForms
 
         End Try
     End Sub
-    Private Sub GridControl2_DragDrop(sender As Object, e As System.Windows.Forms.DragEventArgs)
+    Private Sub GridControl2_DragDrop(sender As Object, e As System.Windows.Forms.DragEventArgs) Handles GridControl2.DragDrop
         Try
             ' Accepts either a NavBarItem or a NavBarItemLink. When both formats are present, the
             ' NavBarItem branch wins.
@@ -391,8 +391,8 @@ Partial Public Class dvEForms
                 UpdateGridHeight()
             End If
         Catch ex As Exception
-            If ControlUseAt = UseAt.Winapp Then
-                WriteLogError(LogLocation.WinApp, ex)
+            If ControlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -403,13 +403,13 @@ Partial Public Class dvEForms
         End Try
     End Sub
 
-    Private Sub GridControl2_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub GridControl2_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles GridControl2.DragEnter
         Try
             ' Every drag shows as a Move, and filtering happens in GridControl2_DragDrop.
             e.Effect = DragDropEffects.Move
         Catch ex As Exception
-            If ControlUseAt = UseAt.Winapp Then
-                WriteLogError(LogLocation.WinApp, ex)
+            If ControlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -419,7 +419,7 @@ Partial Public Class dvEForms
 
         End Try
     End Sub
-    Private Sub GridView3_CalcRowHeight(sender As Object, e As RowHeightEventArgs)
+    Private Sub GridView3_CalcRowHeight(sender As Object, e As RowHeightEventArgs) Handles GridView3.CalcRowHeight
         Try
             Dim view As GridView = TryCast(sender, GridView)
             ' Only TABLE rows are resized, and their VALUE must be a MyItem. If the cast fails,
@@ -436,8 +436,8 @@ Partial Public Class dvEForms
                 End If
             End If
         Catch ex As Exception
-            If ControlUseAt = UseAt.Winapp Then
-                WriteLogError(LogLocation.WinApp, ex)
+            If ControlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -447,7 +447,7 @@ Partial Public Class dvEForms
 
         End Try
     End Sub
-    Private Sub GridView3_ShownEditor(sender As Object, e As System.EventArgs)
+    Private Sub GridView3_ShownEditor(sender As Object, e As System.EventArgs) Handles GridView3.ShownEditor
         Try
             Dim view As GridView = TryCast(sender, GridView)
             ' With SIZE 3 the editor keeps its cell width.

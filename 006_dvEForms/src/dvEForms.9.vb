@@ -28,7 +28,7 @@ Partial Public Class dvEForms
     ''' matches TEXT but "textbox" does not match TEXTBOX. An unmatched TYPE assigns no editor, and
     ''' the column default applies.
     ''' </summary>
-    Private Sub GridView3_CustomRowCellEdit(sender As Object, e As DevExpress.XtraGrid.Views.Grid.CustomRowCellEditEventArgs)
+    Private Sub GridView3_CustomRowCellEdit(sender As Object, e As DevExpress.XtraGrid.Views.Grid.CustomRowCellEditEventArgs) Handles GridView3.CustomRowCellEdit
         Try
             Dim View As GridView = sender
             'CustomProp 
@@ -208,13 +208,13 @@ Partial Public Class dvEForms
     End Sub
 
 
-    Private Sub GridView3_RowCellStyle(sender As Object, e As RowCellStyleEventArgs)
+    Private Sub GridView3_RowCellStyle(sender As Object, e As RowCellStyleEventArgs) Handles GridView3.RowCellStyle
     End Sub
 
     ''' <summary>
     ''' Gives each master row a single delete button handled by deleteMasterRow.
     ''' </summary>
-    Private Sub GridView2_CustomRowCellEdit(sender As Object, e As CustomRowCellEditEventArgs)
+    Private Sub GridView2_CustomRowCellEdit(sender As Object, e As CustomRowCellEditEventArgs) Handles GridView2.CustomRowCellEdit
         Try
             Dim View As GridView = sender
             If e.Column.FieldName = "DELETE" Then
@@ -274,7 +274,7 @@ Partial Public Class dvEForms
     ''' Master rows with a non-empty NAME are shaded light gray. A sender that is not a GridView
     ''' leaves View as Nothing and ends in the Catch block.
     ''' </summary>
-    Private Sub GridView2_RowStyle(sender As Object, e As RowStyleEventArgs)
+    Private Sub GridView2_RowStyle(sender As Object, e As RowStyleEventArgs) Handles GridView2.RowStyle
         Dim View As GridView = TryCast(sender, GridView)
 
         Try
@@ -294,10 +294,10 @@ Partial Public Class dvEForms
         End Try
     End Sub
 
-    Private Sub picLogo_Click(sender As Object, e As EventArgs)
+    Private Sub picLogo_Click(sender As Object, e As EventArgs) Handles picLogo.Click
     End Sub
 
-    Private Sub txtFooter_Click(sender As Object, e As EventArgs)
+    Private Sub txtFooter_Click(sender As Object, e As EventArgs) Handles txtFooter.Click
         ' blnSwitch starts False, so the first click selects all the footer text and the next
         ' click clears the selection.
         If blnSwitch = True Then

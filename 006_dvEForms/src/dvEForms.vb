@@ -150,8 +150,6 @@ Partial Public Class dvEForms
     ''' </summary>
     Private strOldDate As DateTime
     Private dynamicFolderpath As String
-    Dim previousVersionNotes As String
-    Dim counterStartsFrom As String
     ''' <summary>
     ''' This one counter is shared by every method of the control that uses it. A loop over i
     ''' must not call another method that also sets i, or the loop's count changes underneath

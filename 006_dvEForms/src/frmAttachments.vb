@@ -83,8 +83,8 @@ Public Class frmAttachments
         Catch ex As Exception
             ' Errors are logged only for the Client_Windows and Server cases. Other values are not
             ' logged.
-            If controlUseAt = UseAt.Client_Windows Then
-                WriteLogError(LogLocation.Windows, ex)
+            If controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -99,8 +99,8 @@ Public Class frmAttachments
 
             Me.DialogResult = DialogResult.Cancel
         Catch ex As Exception
-            If controlUseAt = UseAt.Client_Windows Then
-                WriteLogError(LogLocation.Windows, ex)
+            If controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -135,8 +135,8 @@ Public Class frmAttachments
                 Me.Text = My.Resources.Resources.EDIT & " " & My.Resources.Resources.Attachments
             End If
         Catch ex As Exception
-            If controlUseAt = UseAt.Client_Windows Then
-                WriteLogError(LogLocation.Windows, ex)
+            If controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -153,8 +153,8 @@ Public Class frmAttachments
             cmbOperator.Enabled = chkAttachmentSize.Checked
             txtAttachSize.Enabled = chkAttachmentSize.Checked
         Catch ex As Exception
-            If controlUseAt = UseAt.Client_Windows Then
-                WriteLogError(LogLocation.Windows, ex)
+            If controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If

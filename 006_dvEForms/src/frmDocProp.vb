@@ -73,12 +73,12 @@ Public Class frmDocProp
 
             LoadApplicationIcon(Me)
         Catch ex As Exception
-            ' Client errors go to the local text log and server errors go to the log database.
+            ' Client errors go to the local text log and server errors go to the server log file.
             Select Case controlUseAt
                 Case UseAt.Client
-                    GalbeRio.WriteLogError(LogLocation.LocalTextLogFile, ex)
+                    GalbeRio.WriteLogError(LogLocation.Client, ex)
                 Case UseAt.Server
-                    GalbeRio.WriteLogError(LogLocation.LogDB, ex)
+                    GalbeRio.WriteLogError(LogLocation.Server, ex)
             End Select
             If show_error Then MessageBox.Show(ex.ToString)
         End Try
@@ -112,9 +112,9 @@ Public Class frmDocProp
         Catch ex As Exception
             Select Case controlUseAt
                 Case UseAt.Client
-                    GalbeRio.WriteLogError(LogLocation.LocalTextLogFile, ex)
+                    GalbeRio.WriteLogError(LogLocation.Client, ex)
                 Case UseAt.Server
-                    GalbeRio.WriteLogError(LogLocation.LogDB, ex)
+                    GalbeRio.WriteLogError(LogLocation.Server, ex)
             End Select
             If show_error Then MessageBox.Show(ex.ToString)
         End Try
@@ -126,9 +126,9 @@ Public Class frmDocProp
         Catch ex As Exception
             Select Case controlUseAt
                 Case UseAt.Client
-                    GalbeRio.WriteLogError(LogLocation.LocalTextLogFile, ex)
+                    GalbeRio.WriteLogError(LogLocation.Client, ex)
                 Case UseAt.Server
-                    GalbeRio.WriteLogError(LogLocation.LogDB, ex)
+                    GalbeRio.WriteLogError(LogLocation.Server, ex)
             End Select
             If show_error Then MessageBox.Show(ex.ToString)
         End Try

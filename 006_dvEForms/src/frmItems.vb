@@ -168,8 +168,8 @@ Public Class frmItems
         Catch ex As Exception
             ' Logging depends on controlUseAt. Any other value only reaches the optional message
             ' box.
-            If controlUseAt = UseAt.dvClient Then : WriteLogError(LogLocation.Log_Application, ex)
-            ElseIf controlUseAt = UseAt.Server Then : WriteLogError(LogLocation.Log_Server, ex)
+            If controlUseAt = UseAt.Client Then : WriteLogError(LogLocation.Client, ex)
+            ElseIf controlUseAt = UseAt.Server Then : WriteLogError(LogLocation.Server, ex)
             End If
             If show_error Then : MessageBox.Show(ex.ToString) : End If
 
@@ -276,8 +276,8 @@ Public Class frmItems
                 Return
             End If
         Catch ex As Exception
-            If controlUseAt = UseAt.dvClient Then : WriteLogError(LogLocation.Log_Application, ex)
-            ElseIf controlUseAt = UseAt.Server Then : WriteLogError(LogLocation.Log_Server, ex)
+            If controlUseAt = UseAt.Client Then : WriteLogError(LogLocation.Client, ex)
+            ElseIf controlUseAt = UseAt.Server Then : WriteLogError(LogLocation.Server, ex)
             End If
             If show_error Then : MessageBox.Show(ex.ToString) : End If
 
@@ -291,8 +291,8 @@ Public Class frmItems
             ' may no longer be one of the values.
             cmbValue.Text = ""
         Catch ex As Exception
-            If controlUseAt = UseAt.dvClient Then : WriteLogError(LogLocation.Log_Application, ex)
-            ElseIf controlUseAt = UseAt.Server Then : WriteLogError(LogLocation.Log_Server, ex)
+            If controlUseAt = UseAt.Client Then : WriteLogError(LogLocation.Client, ex)
+            ElseIf controlUseAt = UseAt.Server Then : WriteLogError(LogLocation.Server, ex)
             End If
             If show_error Then : MessageBox.Show(ex.ToString) : End If
 
@@ -331,8 +331,8 @@ Public Class frmItems
                 End If
             End If
         Catch ex As Exception
-            If controlUseAt = UseAt.dvClient Then : WriteLogError(LogLocation.Log_Application, ex)
-            ElseIf controlUseAt = UseAt.Server Then : WriteLogError(LogLocation.Log_Server, ex)
+            If controlUseAt = UseAt.Client Then : WriteLogError(LogLocation.Client, ex)
+            ElseIf controlUseAt = UseAt.Server Then : WriteLogError(LogLocation.Server, ex)
             End If
             If show_error Then : MessageBox.Show(ex.ToString) : End If
 
@@ -343,8 +343,8 @@ Public Class frmItems
         Try
             Me.DialogResult = DialogResult.Cancel
         Catch ex As Exception
-            If controlUseAt = UseAt.dvClient Then : WriteLogError(LogLocation.Log_Application, ex)
-            ElseIf controlUseAt = UseAt.Server Then : WriteLogError(LogLocation.Log_Server, ex)
+            If controlUseAt = UseAt.Client Then : WriteLogError(LogLocation.Client, ex)
+            ElseIf controlUseAt = UseAt.Server Then : WriteLogError(LogLocation.Server, ex)
             End If
             If show_error Then : MessageBox.Show(ex.ToString) : End If
 
@@ -362,8 +362,8 @@ Public Class frmItems
                 FillFields()
             End If
         Catch ex As Exception
-            If controlUseAt = UseAt.dvClient Then : WriteLogError(LogLocation.Log_Application, ex)
-            ElseIf controlUseAt = UseAt.Server Then : WriteLogError(LogLocation.Log_Server, ex)
+            If controlUseAt = UseAt.Client Then : WriteLogError(LogLocation.Client, ex)
+            ElseIf controlUseAt = UseAt.Server Then : WriteLogError(LogLocation.Server, ex)
             End If
             If show_error Then : MessageBox.Show(ex.ToString) : End If
 

@@ -76,7 +76,7 @@ Partial Public Class frmNewWFStep
             Dim drCondition As DataRow
             ' Any other index data type gets no rows, so the lookup is left empty.
             Select Case idxType
-                Case IndexDataType.IDXTYPE_STRING
+                Case IndexDataType.Text
                     drCondition = dtCons.NewRow
                     ' These IDs are the values stored in AUTOTRANSINDEXCONDITION, so they must
                     ' keep their meaning. 0 means equality for both strings and numbers, 5 and 6
@@ -96,7 +96,7 @@ Partial Public Class frmNewWFStep
                     drCondition.Item("CONDITIONNAME") = My.Resources.Resources.Criteria_IsNot
                     dtCons.Rows.Add(drCondition)
 
-                Case IndexDataType.IDXTYPE_INTEGER, IndexDataType.IDXTYPE_NUMERIC
+                Case IndexDataType.DateTime, IndexDataType.Numner
 
                     drCondition = dtCons.NewRow
                     drCondition.Item("ID") = 0

@@ -170,7 +170,7 @@ Partial Public Class frmNewWFStep
             End If
         Catch ex As Exception
             ' Errors are only logged, and the place they are logged to follows _controlUseAt.
-            If _controlUseAt = UseAt.Local Then
+            If _controlUseAt = UseAt.Client Then
                 WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(GalbeRio.LogLocation.Server, ex)
@@ -229,7 +229,7 @@ Partial Public Class frmNewWFStep
                 col.AppearanceHeader.Font = New System.Drawing.Font(col.AppearanceHeader.Font.FontFamily, 8.25!, System.Drawing.FontStyle.Italic)
             Next
         Catch ex As Exception
-            If _controlUseAt = UseAt.Local Then
+            If _controlUseAt = UseAt.Client Then
                 WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(GalbeRio.LogLocation.Server, ex)
@@ -268,7 +268,7 @@ Partial Public Class frmNewWFStep
             lkpAutoTransTo.Properties.ShowHeader = True
             dSource.Dispose()
         Catch ex As Exception
-            If _controlUseAt = UseAt.Local Then
+            If _controlUseAt = UseAt.Client Then
                 WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(GalbeRio.LogLocation.Server, ex)
@@ -312,7 +312,7 @@ Partial Public Class frmNewWFStep
             lkpAutoTransElse.Properties.ShowHeader = True
             dSource.Dispose()
         Catch ex As Exception
-            If _controlUseAt = UseAt.Local Then
+            If _controlUseAt = UseAt.Client Then
                 WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(GalbeRio.LogLocation.Server, ex)
@@ -339,7 +339,7 @@ Partial Public Class frmNewWFStep
             lkpIndex.Properties.ShowHeader = False
             objProfile.Dispose()
         Catch ex As Exception
-            If _controlUseAt = UseAt.Local Then
+            If _controlUseAt = UseAt.Client Then
                 WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(GalbeRio.LogLocation.Server, ex)

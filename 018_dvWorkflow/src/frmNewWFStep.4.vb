@@ -317,7 +317,7 @@ Partial Public Class frmNewWFStep
             ' below. When it fails, the step already holds the new values, but the dialog stays
             ' open.
             For Each Trans As WFStepTransitions In objWFSteps.STEPTRANSITIONS
-                If Trans.TRANSOCCURSWHEN = TransOccursWhen.Participant Then
+                If Trans.TRANSOCCURSWHEN = TransOccursWhen.XParticipants Then
                     If Trans.ValidateParticipantCount(objWFSteps) = False Then
                         XtraMessageBox.Show(Me, String.Format(Message("W25A"), Trans.ACTIONNAME), GalbeRio.ModMain.strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                         tcMain.SelectedTabPageIndex = 0

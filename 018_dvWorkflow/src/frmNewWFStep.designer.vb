@@ -223,7 +223,7 @@ Partial Class frmNewWFStep
         resources.ApplyResources(Me.dvAttachParticipants, "dvAttachParticipants")
         Me.dvAttachParticipants.AllowDelete = True
         Me.dvAttachParticipants.ConnectionString = ""
-        Me.dvAttachParticipants.ControlUseAt = dvAttachment.dvAttachment.UseAt.dv
+        Me.dvAttachParticipants.ControlUseAt = dvAttachment.dvAttachment.UseAt.Server
         Me.dvAttachParticipants.InnerBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.[Default]
         Me.dvAttachParticipants.InstanceID = 0
         Me.dvAttachParticipants.IsAllowExternalUser = False
@@ -246,7 +246,7 @@ Partial Class frmNewWFStep
         resources.ApplyResources(Me.dvAttachRefDoc, "dvAttachRefDoc")
         Me.dvAttachRefDoc.AllowDelete = True
         Me.dvAttachRefDoc.ConnectionString = ""
-        Me.dvAttachRefDoc.ControlUseAt = dvAttachment.dvAttachment.UseAt.dv
+        Me.dvAttachRefDoc.ControlUseAt = dvAttachment.dvAttachment.UseAt.Server
         Me.dvAttachRefDoc.InnerBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.[Default]
         Me.dvAttachRefDoc.InstanceID = 0
         Me.dvAttachRefDoc.IsAllowExternalUser = False
@@ -694,7 +694,7 @@ Partial Class frmNewWFStep
         resources.ApplyResources(Me.dvAttachReminderTo, "dvAttachReminderTo")
         Me.dvAttachReminderTo.AllowDelete = True
         Me.dvAttachReminderTo.ConnectionString = ""
-        Me.dvAttachReminderTo.ControlUseAt = dvAttachment.dvAttachment.UseAt.dv
+        Me.dvAttachReminderTo.ControlUseAt = dvAttachment.dvAttachment.UseAt.Server
         Me.dvAttachReminderTo.InnerBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.[Default]
         Me.dvAttachReminderTo.InstanceID = 0
         Me.dvAttachReminderTo.IsAllowExternalUser = False
@@ -787,7 +787,7 @@ Partial Class frmNewWFStep
         resources.ApplyResources(Me.dvAttachODTo, "dvAttachODTo")
         Me.dvAttachODTo.AllowDelete = True
         Me.dvAttachODTo.ConnectionString = ""
-        Me.dvAttachODTo.ControlUseAt = dvAttachment.dvAttachment.UseAt.dv
+        Me.dvAttachODTo.ControlUseAt = dvAttachment.dvAttachment.UseAt.Server
         Me.dvAttachODTo.InnerBorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.[Default]
         Me.dvAttachODTo.InstanceID = 0
         Me.dvAttachODTo.IsAllowExternalUser = False

@@ -248,34 +248,34 @@ Public Class frmNewWorkFlow
                     chkHideDocument.Checked = objWorkflow.HideDocument
                     ' Start actions read the Trans* fields and cancel actions the matching CTrans*
                     ' fields. FlagDoc and Rename have no second value.
-                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.FlagDoc, objWorkflow.TransFlagID, Nothing)
-                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.Copy, objWorkflow.TransCopyLoc, objWorkflow.TransCopyLoc)
-                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.Move, objWorkflow.TransMoveLoc, objWorkflow.TransMoveLoc)
-                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.EXPORT, objWorkflow.TRANSEXPORT, objWorkflow.TRANSEXPORT)
-                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.DocNotes, objWorkflow.TransDocNotes, objWorkflow.TransDocNotes)
-                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.IndexValue, objWorkflow.TransIndexIDs, objWorkflow.TransIndexValues)
-                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SectionID, objWorkflow.TransSectionID, objWorkflow.TransSectionID)
-                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SectionTemplateID, objWorkflow.TransSecTempID, objWorkflow.TransSecTempID)
-                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.LinkPath, objWorkflow.TransLinkLoc, objWorkflow.TransLinkLoc)
-                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.RelateLocation, objWorkflow.TransRelateTo, objWorkflow.TransRelateTo)
-                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.Rename, objWorkflow.TransRenameFile, Nothing)
+                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetFlag, objWorkflow.TransFlagID, Nothing)
+                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.CopyFile, objWorkflow.TransCopyLoc, objWorkflow.TransCopyLoc)
+                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.MoveFile, objWorkflow.TransMoveLoc, objWorkflow.TransMoveLoc)
+                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetExportTo, objWorkflow.TRANSEXPORT, objWorkflow.TRANSEXPORT)
+                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetDocNotes, objWorkflow.TransDocNotes, objWorkflow.TransDocNotes)
+                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetIndex, objWorkflow.TransIndexIDs, objWorkflow.TransIndexValues)
+                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetSection, objWorkflow.TransSectionID, objWorkflow.TransSectionID)
+                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetSecurity, objWorkflow.TransSecTempID, objWorkflow.TransSecTempID)
+                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetLink, objWorkflow.TransLinkLoc, objWorkflow.TransLinkLoc)
+                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetRelation, objWorkflow.TransRelateTo, objWorkflow.TransRelateTo)
+                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.RenameFile, objWorkflow.TransRenameFile, Nothing)
                     dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.EmailTemplate, objWorkflow.TransEmailTemplate, objWorkflow.TransEmailTemplate)
-                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.Description, objWorkflow.TransDesc, objWorkflow.TransDesc)
+                    dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetDescription, objWorkflow.TransDesc, objWorkflow.TransDesc)
                     dvTransInitialAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.CONVERTTOPDF, objWorkflow.TRANSCONVERTTOPDF, objWorkflow.TRANSCONVERTTOPDF)
 
-                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.FlagDoc, objWorkflow.CTransFlagID, Nothing)
-                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.Copy, objWorkflow.CTransCopyLoc, objWorkflow.CTransCopyLoc)
-                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.Move, objWorkflow.CTransMoveLoc, objWorkflow.CTransMoveLoc)
-                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.EXPORT, objWorkflow.CTRANSEXPORT, objWorkflow.CTRANSEXPORT)
-                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.DocNotes, objWorkflow.CTransDocNotes, objWorkflow.CTransDocNotes)
-                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.IndexValue, objWorkflow.CTransIndexIDs, objWorkflow.CTransIndexValues)
-                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SectionID, objWorkflow.CTransSectionID, objWorkflow.CTransSectionID)
-                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SectionTemplateID, objWorkflow.CTransSecTempID, objWorkflow.CTransSecTempID)
-                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.LinkPath, objWorkflow.CTransLinkLoc, objWorkflow.CTransLinkLoc)
-                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.RelateLocation, objWorkflow.CTransRelateTo, objWorkflow.CTransRelateTo)
-                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.Rename, objWorkflow.CTransRenameFile, Nothing)
+                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetFlag, objWorkflow.CTransFlagID, Nothing)
+                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.CopyFile, objWorkflow.CTransCopyLoc, objWorkflow.CTransCopyLoc)
+                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.MoveFile, objWorkflow.CTransMoveLoc, objWorkflow.CTransMoveLoc)
+                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetExportTo, objWorkflow.CTRANSEXPORT, objWorkflow.CTRANSEXPORT)
+                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetDocNotes, objWorkflow.CTransDocNotes, objWorkflow.CTransDocNotes)
+                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetIndex, objWorkflow.CTransIndexIDs, objWorkflow.CTransIndexValues)
+                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetSection, objWorkflow.CTransSectionID, objWorkflow.CTransSectionID)
+                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetSecurity, objWorkflow.CTransSecTempID, objWorkflow.CTransSecTempID)
+                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetLink, objWorkflow.CTransLinkLoc, objWorkflow.CTransLinkLoc)
+                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetRelation, objWorkflow.CTransRelateTo, objWorkflow.CTransRelateTo)
+                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.RenameFile, objWorkflow.CTransRenameFile, Nothing)
                     dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.EmailTemplate, objWorkflow.CTransEmailTemplate, objWorkflow.CTransEmailTemplate)
-                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.Description, objWorkflow.CTransDesc, objWorkflow.CTransDesc)
+                    dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetDescription, objWorkflow.CTransDesc, objWorkflow.CTransDesc)
                     dvTransCancelAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.CONVERTTOPDF, objWorkflow.CTRANSCONVERTTOPDF, objWorkflow.CTRANSCONVERTTOPDF)
 
                     If objWorkflow.FolderTrigger <> "" Then
@@ -520,38 +520,38 @@ Public Class frmNewWorkFlow
             End If
             ' A Copy, Move or Link action whose shown target equals the LocationDeleted text
             ' blocks the save. The same four checks follow for the cancel actions.
-            If dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.Copy).Item("TOVALUE").ToString = My.Resources.LocationDeleted Then
+            If dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.CopyFile).Item("TOVALUE").ToString = My.Resources.LocationDeleted Then
                 XtraMessageBox.Show(Me, mainmodule.Message("W32"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
-            If dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.Move).Item("TOVALUE").ToString = My.Resources.LocationDeleted Then
+            If dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.MoveFile).Item("TOVALUE").ToString = My.Resources.LocationDeleted Then
                 XtraMessageBox.Show(Me, mainmodule.Message("W32"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
-            If dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.LinkPath).Item("TOVALUE").ToString = My.Resources.LocationDeleted Then
+            If dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetLink).Item("TOVALUE").ToString = My.Resources.LocationDeleted Then
                 XtraMessageBox.Show(Me, mainmodule.Message("W32"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
             ' Relate locations are matched with Contains rather than equality, so the
             ' deleted-location marker anywhere in the text blocks the save.
-            If dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.RelateLocation).Item("TOVALUE").ToString.Contains(My.Resources.LocationDeleted) Then
+            If dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetRelation).Item("TOVALUE").ToString.Contains(My.Resources.LocationDeleted) Then
                 XtraMessageBox.Show(Me, mainmodule.Message("W32"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
 
-            If dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.Copy).Item("TOVALUE").ToString = My.Resources.LocationDeleted Then
+            If dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.CopyFile).Item("TOVALUE").ToString = My.Resources.LocationDeleted Then
                 XtraMessageBox.Show(Me, mainmodule.Message("W32"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
-            If dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.Move).Item("TOVALUE").ToString = My.Resources.LocationDeleted Then
+            If dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.MoveFile).Item("TOVALUE").ToString = My.Resources.LocationDeleted Then
                 XtraMessageBox.Show(Me, mainmodule.Message("W32"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
-            If dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.LinkPath).Item("TOVALUE").ToString = My.Resources.LocationDeleted Then
+            If dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetLink).Item("TOVALUE").ToString = My.Resources.LocationDeleted Then
                 XtraMessageBox.Show(Me, mainmodule.Message("W32"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
-            If dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.RelateLocation).Item("TOVALUE").ToString.Contains(My.Resources.LocationDeleted) Then
+            If dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetRelation).Item("TOVALUE").ToString.Contains(My.Resources.LocationDeleted) Then
                 XtraMessageBox.Show(Me, mainmodule.Message("W32"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
@@ -580,72 +580,72 @@ Public Class frmNewWorkFlow
             objWorkflow.CreatedBy = _UserId
 
             '''''''''''''''''Populate Transition Object'''''''''''''''
-            If dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.FlagDoc).Item("TOVALUE").ToString = "" Then
+            If dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetFlag).Item("TOVALUE").ToString = "" Then
                 ' An empty flag selection is stored as 0. A non-numeric value, or one outside the
                 ' Short range, throws and ends in the catch before any transaction is opened.
                 objWorkflow.TransFlagID = 0
             Else
-                objWorkflow.TransFlagID = Convert.ToInt16(dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.FlagDoc).Item("TOVALUE"))
+                objWorkflow.TransFlagID = Convert.ToInt16(dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetFlag).Item("TOVALUE"))
             End If
             ' Location-type actions store TOVALUE1, while the deleted-location checks above read
             ' TOVALUE.
-            objWorkflow.TransCopyLoc = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.Copy).Item("TOVALUE1").ToString
-            objWorkflow.TransMoveLoc = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.Move).Item("TOVALUE1").ToString
-            objWorkflow.TRANSEXPORT = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.EXPORT).Item("TOVALUE1").ToString
-            objWorkflow.TransDocNotes = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.DocNotes).Item("TOVALUE").ToString
-            objWorkflow.TransDesc = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.Description).Item("TOVALUE").ToString
+            objWorkflow.TransCopyLoc = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.CopyFile).Item("TOVALUE1").ToString
+            objWorkflow.TransMoveLoc = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.MoveFile).Item("TOVALUE1").ToString
+            objWorkflow.TRANSEXPORT = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetExportTo).Item("TOVALUE1").ToString
+            objWorkflow.TransDocNotes = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetDocNotes).Item("TOVALUE").ToString
+            objWorkflow.TransDesc = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetDescription).Item("TOVALUE").ToString
 
             ' Index actions store IDs from TOVALUE1 and values from TOVALUE2. Both are set to
             ' Nothing together when TOVALUE is empty, so they never get out of step.
-            If dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.IndexValue).Item("TOVALUE").ToString = "" Then
+            If dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetIndex).Item("TOVALUE").ToString = "" Then
                 objWorkflow.TransIndexIDs = Nothing
                 objWorkflow.TransIndexValues = Nothing
             Else
-                objWorkflow.TransIndexIDs = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.IndexValue).Item("TOVALUE1").ToString
-                objWorkflow.TransIndexValues = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.IndexValue).Item("TOVALUE2").ToString
+                objWorkflow.TransIndexIDs = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetIndex).Item("TOVALUE1").ToString
+                objWorkflow.TransIndexValues = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetIndex).Item("TOVALUE2").ToString
             End If
 
-            objWorkflow.TransSectionID = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SectionID).Item("TOVALUE").ToString
-            If dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SectionTemplateID).Item("TOVALUE").ToString = "" Then
+            objWorkflow.TransSectionID = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetSection).Item("TOVALUE").ToString
+            If dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetSecurity).Item("TOVALUE").ToString = "" Then
                 objWorkflow.TransSecTempID = Nothing
             Else
-                objWorkflow.TransSecTempID = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SectionTemplateID).Item("TOVALUE").ToString
+                objWorkflow.TransSecTempID = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetSecurity).Item("TOVALUE").ToString
             End If
-            objWorkflow.TransLinkLoc = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.LinkPath).Item("TOVALUE1").ToString
-            objWorkflow.TransRelateTo = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.RelateLocation).Item("TOVALUE1").ToString
-            objWorkflow.TransRenameFile = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.Rename).Item("TOVALUE").ToString
+            objWorkflow.TransLinkLoc = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetLink).Item("TOVALUE1").ToString
+            objWorkflow.TransRelateTo = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetRelation).Item("TOVALUE1").ToString
+            objWorkflow.TransRenameFile = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.RenameFile).Item("TOVALUE").ToString
             If dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.EmailTemplate).Item("TOVALUE").ToString = "" Then
                 objWorkflow.TransEmailTemplate = Nothing
             Else
                 objWorkflow.TransEmailTemplate = dvTransInitialAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.EmailTemplate).Item("TOVALUE").ToString
             End If
 
-            If dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.FlagDoc).Item("TOVALUE").ToString = "" Then
+            If dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetFlag).Item("TOVALUE").ToString = "" Then
                 objWorkflow.CTransFlagID = 0
             Else
-                objWorkflow.CTransFlagID = Convert.ToInt16(dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.FlagDoc).Item("TOVALUE"))
+                objWorkflow.CTransFlagID = Convert.ToInt16(dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetFlag).Item("TOVALUE"))
             End If
-            objWorkflow.CTransCopyLoc = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.Copy).Item("TOVALUE1").ToString
-            objWorkflow.CTransMoveLoc = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.Move).Item("TOVALUE1").ToString
-            objWorkflow.CTRANSEXPORT = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.EXPORT).Item("TOVALUE1").ToString
-            objWorkflow.CTransDocNotes = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.DocNotes).Item("TOVALUE").ToString
-            objWorkflow.CTransDesc = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.Description).Item("TOVALUE").ToString
-            If dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.IndexValue).Item("TOVALUE").ToString = "" Then
+            objWorkflow.CTransCopyLoc = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.CopyFile).Item("TOVALUE1").ToString
+            objWorkflow.CTransMoveLoc = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.MoveFile).Item("TOVALUE1").ToString
+            objWorkflow.CTRANSEXPORT = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetExportTo).Item("TOVALUE1").ToString
+            objWorkflow.CTransDocNotes = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetDocNotes).Item("TOVALUE").ToString
+            objWorkflow.CTransDesc = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetDescription).Item("TOVALUE").ToString
+            If dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetIndex).Item("TOVALUE").ToString = "" Then
                 objWorkflow.CTransIndexIDs = Nothing
                 objWorkflow.CTransIndexValues = Nothing
             Else
-                objWorkflow.CTransIndexIDs = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.IndexValue).Item("TOVALUE1").ToString
-                objWorkflow.CTransIndexValues = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.IndexValue).Item("TOVALUE2").ToString
+                objWorkflow.CTransIndexIDs = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetIndex).Item("TOVALUE1").ToString
+                objWorkflow.CTransIndexValues = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetIndex).Item("TOVALUE2").ToString
             End If
-            objWorkflow.CTransSectionID = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SectionID).Item("TOVALUE").ToString
-            If dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SectionTemplateID).Item("TOVALUE").ToString = "" Then
+            objWorkflow.CTransSectionID = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetSection).Item("TOVALUE").ToString
+            If dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetSecurity).Item("TOVALUE").ToString = "" Then
                 objWorkflow.CTransSecTempID = Nothing
             Else
-                objWorkflow.CTransSecTempID = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SectionTemplateID).Item("TOVALUE").ToString
+                objWorkflow.CTransSecTempID = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetSecurity).Item("TOVALUE").ToString
             End If
-            objWorkflow.CTransLinkLoc = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.LinkPath).Item("TOVALUE1").ToString
-            objWorkflow.CTransRelateTo = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.RelateLocation).Item("TOVALUE1").ToString
-            objWorkflow.CTransRenameFile = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.Rename).Item("TOVALUE").ToString
+            objWorkflow.CTransLinkLoc = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetLink).Item("TOVALUE1").ToString
+            objWorkflow.CTransRelateTo = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetRelation).Item("TOVALUE1").ToString
+            objWorkflow.CTransRenameFile = dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.RenameFile).Item("TOVALUE").ToString
             If dvTransCancelAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.EmailTemplate).Item("TOVALUE").ToString = "" Then
                 objWorkflow.CTransEmailTemplate = Nothing
             Else
@@ -708,9 +708,9 @@ Public Class frmNewWorkFlow
             Dim flag As Boolean = False
             Select Case mOpMode
                 Case OpenMode.NewEntry
-                    flag = objWorkflow.SaveWorkflow(JalraVex.SaveMode.NewEntry, objWorkflow)
+                    flag = objWorkflow.SaveWorkflow(JalraVex.SaveMode.Insert, objWorkflow)
                 Case OpenMode.EditEntry
-                    flag = objWorkflow.SaveWorkflow(JalraVex.SaveMode.EditEntry, objWorkflow)
+                    flag = objWorkflow.SaveWorkflow(JalraVex.SaveMode.Update, objWorkflow)
             End Select
             If flag = True Then
                 ' Steps are saved only after the workflow row saves. Each step gets
@@ -720,9 +720,9 @@ Public Class frmNewWorkFlow
                 For Each wfstp As JalraVex.MelranexWorkflow.WFSteps In objWorkflow.Steps
                     wfstp.WFID = objWorkflow.WFID
                     If wfstp.TRANSTYPE = "N" Then
-                        WFStepsFlag = wfstp.SaveSteps(JalraVex.SaveMode.NewEntry, wfstp)
+                        WFStepsFlag = wfstp.SaveSteps(JalraVex.SaveMode.Insert, wfstp)
                     ElseIf wfstp.TRANSTYPE = "E" Then
-                        WFStepsFlag = wfstp.SaveSteps(JalraVex.SaveMode.EditEntry, wfstp)
+                        WFStepsFlag = wfstp.SaveSteps(JalraVex.SaveMode.Update, wfstp)
                     End If
                     If WFStepsFlag = False Then
                         Exit For
@@ -733,11 +733,11 @@ Public Class frmNewWorkFlow
                         ' "D" map to insert, update and delete.
                         stepTran.STEPID = wfstp.STEPID
                         If stepTran.TRANSTYPE = "N" Then
-                            WFTranFlag = stepTran.SaveTransitions(JalraVex.SaveMode.NewEntry, stepTran)
+                            WFTranFlag = stepTran.SaveTransitions(JalraVex.SaveMode.Insert, stepTran)
                         ElseIf stepTran.TRANSTYPE = "E" Then
-                            WFTranFlag = stepTran.SaveTransitions(JalraVex.SaveMode.EditEntry, stepTran)
+                            WFTranFlag = stepTran.SaveTransitions(JalraVex.SaveMode.Update, stepTran)
                         ElseIf stepTran.TRANSTYPE = "D" Then
-                            WFTranFlag = stepTran.SaveTransitions(JalraVex.SaveMode.DeleteEntry, stepTran)
+                            WFTranFlag = stepTran.SaveTransitions(JalraVex.SaveMode.Delete, stepTran)
                         End If
                         If WFTranFlag = False Then
                             Exit For
@@ -746,7 +746,7 @@ Public Class frmNewWorkFlow
                     ' Transitions removed from a step are kept in DELETEDSTEPTRANSITIONS and
                     ' deleted after that step's current transitions are saved.
                     For Each deletedTran As JalraVex.MelranexWorkflow.WFStepTransitions In wfstp.DELETEDSTEPTRANSITIONS
-                        WFTranFlag = deletedTran.SaveTransitions(JalraVex.SaveMode.DeleteEntry, deletedTran)
+                        WFTranFlag = deletedTran.SaveTransitions(JalraVex.SaveMode.Delete, deletedTran)
                         If WFTranFlag = False Then
                             Exit For
                         End If
@@ -755,7 +755,7 @@ Public Class frmNewWorkFlow
                 ' Removed steps are deleted only after all remaining steps and their transitions
                 ' have been written.
                 For Each stp As JalraVex.MelranexWorkflow.WFSteps In objWorkflow.DeletedSteps
-                    WFStepsFlag = stp.SaveSteps(JalraVex.SaveMode.DeleteEntry, stp)
+                    WFStepsFlag = stp.SaveSteps(JalraVex.SaveMode.Delete, stp)
                     If WFStepsFlag = False Then
                         Exit For
                     End If
@@ -1145,15 +1145,15 @@ Public Class frmNewWorkFlow
                 ws.REMINDERSUBJECT = ""
                 ws.REMINDERMESSAGE = ""
                 ws.REMINDBEFORE = 0
-                ws.REMINDUNIT = JalraVex.ReminderUnit.None
+                ws.REMINDUNIT = JalraVex.ReminderUnit.Hours
                 ws.PREVENTDELEGATE = False
                 ws.ENABLEAUTOTRANSITION = False
-                ws.AUTOTRANSFLG = JalraVex.AutomaticTransitionFlag.None
+                ws.AUTOTRANSFLG = JalraVex.AutomaticTransitionFlag.NoActionTaken
                 ws.AUTOTRANSDAYS = 0
                 ws.AUTOTRANSINDEXES = ""
                 ws.AUTOTRANSINDEXVAL = ""
-                ws.AUTOTRANSINDEXCONDITION = JalraVex.AutomaticTransitionCondition.AND_
-                ws.AUTOTRANSMODE = JalraVex.AutomaticTransitionMode.None
+                ws.AUTOTRANSINDEXCONDITION = JalraVex.AutomaticTransitionCondition.EqualTo
+                ws.AUTOTRANSMODE = JalraVex.AutomaticTransitionMode.NextTransition
                 ws.AUTOTRANSTO = ""
                 ws.AUTOTRANSELSE = ""
                 ws.ENABLEOVERDUENOTIFICATION = False

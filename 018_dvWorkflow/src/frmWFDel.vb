@@ -4,6 +4,12 @@ Imports GalbeRio
 ''' acknowledge the deletion first.
 ''' </summary>
 Public Class frmWFDel
+    ''' <summary>
+    ''' The OpenFor value the step delete passes to New (014's copy passes 1).
+    ''' </summary>
+    Public Enum DeleteType As Short
+        Steps = 1
+    End Enum
     Private Sub frmWFDel_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             LoadApplicationIcon(Me)
@@ -21,7 +27,7 @@ Public Class frmWFDel
             ' Errors are logged, not rethrown. If _controlUseAt is neither Client nor Server,
             ' nothing is written.
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Local, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -34,7 +40,7 @@ Public Class frmWFDel
             cmdOk.Enabled = chkAgree.Checked
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Local, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -46,7 +52,7 @@ Public Class frmWFDel
             Me.DialogResult = Windows.Forms.DialogResult.Cancel
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Local, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -58,7 +64,7 @@ Public Class frmWFDel
             Me.DialogResult = Windows.Forms.DialogResult.OK
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Local, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If

@@ -67,7 +67,7 @@ Public Class frmWFDesigner
             ' This pattern is used in every handler. Errors are logged, never rethrown, and if
             ' _controlUseAt is neither Client nor Server the error is dropped silently.
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -96,7 +96,7 @@ Public Class frmWFDesigner
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -110,7 +110,7 @@ Public Class frmWFDesigner
             Return My.Resources.WFEndText
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -122,7 +122,7 @@ Public Class frmWFDesigner
             Return My.Resources.WFdesign_msg1
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -138,7 +138,7 @@ Public Class frmWFDesigner
             Return _HtmlFileLocation & "\js\info.png"
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -200,7 +200,7 @@ Public Class frmWFDesigner
             Return tid
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -242,7 +242,7 @@ Public Class frmWFDesigner
             Next
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -280,7 +280,7 @@ Public Class frmWFDesigner
             Next
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -310,7 +310,7 @@ Public Class frmWFDesigner
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -336,7 +336,7 @@ Public Class frmWFDesigner
                     ' AUTOTRANSTO holds a transition ID when the mode is Forward. Deleting that
                     ' transition would leave the automatic transition without a target, so the
                     ' delete stops with W31.
-                    If objStep.ENABLEAUTOTRANSITION AndAlso objStep.AUTOTRANSMODE = AutomaticTransitionMode.Forward AndAlso objStep.AUTOTRANSTO = objWFTrans.TRANSID Then
+                    If objStep.ENABLEAUTOTRANSITION AndAlso objStep.AUTOTRANSMODE = AutomaticTransitionMode.NextTransition AndAlso objStep.AUTOTRANSTO = objWFTrans.TRANSID Then
                         XtraMessageBox.Show(Me, Message("W31"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                         Return
                     End If
@@ -370,7 +370,7 @@ Public Class frmWFDesigner
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -440,7 +440,7 @@ Public Class frmWFDesigner
                                     changesToolTip.Append(String.Format(My.Resources.tipTrans_PerformedBy, TitleValueSep & My.Resources.tipTrans_PerformedByVal2)).Append("♠")
                                 Case TransOccursWhen.AnyParticipant
                                     changesToolTip.Append(String.Format(My.Resources.tipTrans_PerformedBy, TitleValueSep & My.Resources.tipTrans_PerformedByVal1)).Append("♠")
-                                Case TransOccursWhen.MajorityParticipants
+                                Case TransOccursWhen.XParticipants
                                     changesToolTip.Append(String.Format(My.Resources.tipTrans_PerformedBy, TitleValueSep & My.Resources.tipTrans_PerformedByVal3)).Append("♠")
                             End Select
                             If objTrans.REQPASSWORD Then
@@ -458,7 +458,7 @@ Public Class frmWFDesigner
             Return Nothing
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -492,7 +492,7 @@ Public Class frmWFDesigner
             Return sid
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -520,7 +520,7 @@ Public Class frmWFDesigner
             Return StepName
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -538,7 +538,7 @@ Public Class frmWFDesigner
             Return o.STEPID
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -576,7 +576,7 @@ Public Class frmWFDesigner
             frmNewStep.Dispose()
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -601,7 +601,7 @@ Public Class frmWFDesigner
             Return "T"
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -621,7 +621,7 @@ Public Class frmWFDesigner
             objWF.Steps.Remove(objWF.Steps.Find(Function(s) s.STEPID = objStepToEdit.STEPID)) : objWF.Steps.Add(objStepToEdit)
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -650,7 +650,7 @@ Public Class frmWFDesigner
             ' Yes/No. Single quotes in the ID are doubled inside the SQL literal.
             Dim objWFInstanceMasters As Integer = Convert.ToInt32(objDB.cmdExecuteScalar("SELECT COUNT(*) FROM WFINSTANCEMASTER WHERE CURRENTSTEP='" & Replace(objStepToDelete.STEPID, "'", "''") & "' AND COMPLETED=0 AND CANCELLED=0", False))
             If objWFInstanceMasters > 0 Then
-                Dim objWFDel As New frmWFDel(frmWFDel.OpenMode.Step)
+                Dim objWFDel As New frmWFDel(frmWFDel.DeleteType.Steps)
                 If objWFDel.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                     DeleteStep = True
                 End If
@@ -678,7 +678,7 @@ Public Class frmWFDesigner
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -702,13 +702,13 @@ Public Class frmWFDesigner
                         ' A forward automatic transition shows its target name; any other mode
                         ' shows the cancelled text. An AUTOTRANSFLG outside the three cases adds
                         ' no section.
-                        Dim tto = If(objStep.AUTOTRANSMODE = AutomaticTransitionMode.Forward, objStep.AUTOTRANSTONAME, My.Resources.tipStep_WFCancelled)
+                        Dim tto = If(objStep.AUTOTRANSMODE = AutomaticTransitionMode.NextTransition, objStep.AUTOTRANSTONAME, My.Resources.tipStep_WFCancelled)
                         Select Case objStep.AUTOTRANSFLG
-                            Case AutomaticTransitionFlag.AfterDays
+                            Case AutomaticTransitionFlag.NoActionTaken
                                 ToolTip.Append(String.Format(My.Resources.tipStep_AutoTransition, TitleValueSep & String.Format(My.Resources.tipStep_AutoTransitionVal0, tto))).Append("♠")
-                            Case AutomaticTransitionFlag.AfterDueDate
+                            Case AutomaticTransitionFlag.Digitalsigned
                                 ToolTip.Append(String.Format(My.Resources.tipStep_AutoTransition, TitleValueSep & String.Format(My.Resources.tipStep_AutoTransitionVal1, tto))).Append("♠")
-                            Case AutomaticTransitionFlag.OnIndexCondition
+                            Case AutomaticTransitionFlag.MatchIndexCriteria
                                 ToolTip.Append(String.Format(My.Resources.tipStep_AutoTransition, TitleValueSep & String.Format(My.Resources.tipStep_AutoTransitionVal2, tto))).Append("♠")
                         End Select
                     End If
@@ -730,7 +730,7 @@ Public Class frmWFDesigner
             Return Nothing
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -794,7 +794,7 @@ Public Class frmWFDesigner
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -815,7 +815,7 @@ Public Class frmWFDesigner
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -830,7 +830,7 @@ Public Class frmWFDesigner
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -845,7 +845,7 @@ Public Class frmWFDesigner
             objWF.WFLOCATIONSIZE = loc
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -870,7 +870,7 @@ Public Class frmWFDesigner
             Return ToolTip.ToString
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -886,7 +886,7 @@ Public Class frmWFDesigner
             WebBrowser1.Document.InvokeScript("DeleteObject")
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -904,7 +904,7 @@ Public Class frmWFDesigner
             WebBrowser1.Document.InvokeScript("EndWorkflow", {5, 5})
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -918,7 +918,7 @@ Public Class frmWFDesigner
             btnAddStep.Down = True : btnArrow.Down = False
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -930,7 +930,7 @@ Public Class frmWFDesigner
             WebBrowser1.Document.InvokeScript("Arrow")
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -948,7 +948,7 @@ Public Class frmWFDesigner
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -962,7 +962,7 @@ Public Class frmWFDesigner
             WebBrowser1.Document.InvokeScript("GetGraphicsProp", {"S"})
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -978,7 +978,7 @@ Public Class frmWFDesigner
             WebBrowser1.Document.InvokeScript("MoveObject", {e.Item.Tag})
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Application, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If

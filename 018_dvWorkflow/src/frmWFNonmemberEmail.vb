@@ -11,7 +11,7 @@ Public Class frmWFNonmemberEmail
             Me.DialogResult = Windows.Forms.DialogResult.Cancel
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Local, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -48,7 +48,7 @@ Public Class frmWFNonmemberEmail
         Catch ex As Exception
             ' Errors are logged, not rethrown. The dialog stays open.
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Local, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -60,7 +60,7 @@ Public Class frmWFNonmemberEmail
             LoadApplicationIcon(Me)
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Local, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If

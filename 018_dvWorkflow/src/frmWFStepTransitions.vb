@@ -132,25 +132,25 @@ Public Class frmWFStepTransitions
                     cmdSetIndex.Tag = objStepTrans.MANDATORYINDEX
                     chkDigitallySign.Checked = objStepTrans.DIGITALLYSIGN
                     chkReqComments.Checked = objStepTrans.REQCOMMENTS
-                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.ApplyLockFlag, objStepTrans.TRANSFLAGID, Nothing)
-                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.CopyToDocID, objStepTrans.TRANSCOPYLOC, objStepTrans.TRANSCOPYLOC)
-                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.MoveToDocID, objStepTrans.TRANSMOVELOC, objStepTrans.TRANSMOVELOC)
-                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.ExportDoc, objStepTrans.TRANSEXPORT, objStepTrans.TRANSEXPORT)
-                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.DocNotes, objStepTrans.TRANSDOCNOTES, objStepTrans.TRANSDOCNOTES)
-                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.Description, objStepTrans.TransDesc, objStepTrans.TransDesc)
-                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.Index, objStepTrans.TRANSINDEXIDS, objStepTrans.TRANSINDEXVALUES)
-                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.Section, objStepTrans.TransSectionID, objStepTrans.TransSectionID)
-                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SecTemp, objStepTrans.TransSecTempID, objStepTrans.TransSecTempID)
-                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.LinkDocID, objStepTrans.TransLinkLoc, objStepTrans.TransLinkLoc)
-                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.RelateTo, objStepTrans.TransRelateTo, objStepTrans.TransRelateTo)
-                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.RenameFilename, objStepTrans.TransRenameFile, Nothing)
+                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetFlag, objStepTrans.TRANSFLAGID, Nothing)
+                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.CopyFile, objStepTrans.TRANSCOPYLOC, objStepTrans.TRANSCOPYLOC)
+                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.MoveFile, objStepTrans.TRANSMOVELOC, objStepTrans.TRANSMOVELOC)
+                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetExportTo, objStepTrans.TRANSEXPORT, objStepTrans.TRANSEXPORT)
+                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetDocNotes, objStepTrans.TRANSDOCNOTES, objStepTrans.TRANSDOCNOTES)
+                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetDescription, objStepTrans.TransDesc, objStepTrans.TransDesc)
+                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetIndex, objStepTrans.TRANSINDEXIDS, objStepTrans.TRANSINDEXVALUES)
+                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetSection, objStepTrans.TransSectionID, objStepTrans.TransSectionID)
+                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetSecurity, objStepTrans.TransSecTempID, objStepTrans.TransSecTempID)
+                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetLink, objStepTrans.TransLinkLoc, objStepTrans.TransLinkLoc)
+                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetRelation, objStepTrans.TransRelateTo, objStepTrans.TransRelateTo)
+                    dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.RenameFile, objStepTrans.TransRenameFile, Nothing)
                     dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.EmailTemplate, objStepTrans.TransEmailTemplate, objStepTrans.TransEmailTemplate)
                     dvTransAction.SetActionValue(dvWFTransitionActions.dvWFTransitionActions.ActionType.ConvertToPdf, objStepTrans.TRANSCONVERTTOPDF, objStepTrans.TRANSCONVERTTOPDF)
             End Select
         Catch ex As Exception
             ' Errors are logged only for the Client and Server locations; any other _controlUseAt
             ' value is not logged.
-            If _controlUseAt = GalbeRio.ModMain.UseAt.Client Then
+            If _controlUseAt = mainmodule.UseAt.Client Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = mainmodule.UseAt.Server Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
@@ -168,7 +168,7 @@ Public Class frmWFStepTransitions
         Try
             Dim tbl As DataTable
             Dim rw As DataRow
-            tbl = objWF.GetWorkflowData(JalraVex.DataFillFormat.DataTable)
+            tbl = objWF.GetWorkflowData(JalraVex.DataFillFormat.DropdownFormat)
             rw = tbl.NewRow
             rw(0) = ""
             rw(1) = ""
@@ -184,7 +184,7 @@ Public Class frmWFStepTransitions
             lkpNextWorkflow.Properties.ShowHeader = False
             tbl.Dispose()
         Catch ex As Exception
-            If _controlUseAt = GalbeRio.ModMain.UseAt.Client Then
+            If _controlUseAt = mainmodule.UseAt.Client Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = mainmodule.UseAt.Server Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
@@ -219,7 +219,7 @@ Public Class frmWFStepTransitions
             lkpMovesToStep.Properties.ShowHeader = False
             tbl.Dispose()
         Catch ex As Exception
-            If _controlUseAt = GalbeRio.ModMain.UseAt.Client Then
+            If _controlUseAt = mainmodule.UseAt.Client Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = mainmodule.UseAt.Server Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
@@ -244,7 +244,7 @@ Public Class frmWFStepTransitions
                 Return False
             End If
         Catch ex As Exception
-            If _controlUseAt = GalbeRio.ModMain.UseAt.Client Then
+            If _controlUseAt = mainmodule.UseAt.Client Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = mainmodule.UseAt.Server Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
@@ -282,7 +282,7 @@ Public Class frmWFStepTransitions
                 chkOnlyAssign.Enabled = True
             End If
         Catch ex As Exception
-            If _controlUseAt = GalbeRio.ModMain.UseAt.Client Then
+            If _controlUseAt = mainmodule.UseAt.Client Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = mainmodule.UseAt.Server Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
@@ -300,7 +300,7 @@ Public Class frmWFStepTransitions
                 spinParticipantCount.Enabled = False
             End If
         Catch ex As Exception
-            If _controlUseAt = GalbeRio.ModMain.UseAt.Client Then
+            If _controlUseAt = mainmodule.UseAt.Client Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = mainmodule.UseAt.Server Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
@@ -317,7 +317,7 @@ Public Class frmWFStepTransitions
             End If
             objEmailDlg.Dispose()
         Catch ex As Exception
-            If _controlUseAt = GalbeRio.ModMain.UseAt.Client Then
+            If _controlUseAt = mainmodule.UseAt.Client Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = mainmodule.UseAt.Server Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
@@ -336,7 +336,7 @@ Public Class frmWFStepTransitions
         Try
             usersPopUp.ShowPopup(Cursor.Position)
         Catch ex As Exception
-            If _controlUseAt = GalbeRio.ModMain.UseAt.Client Then
+            If _controlUseAt = mainmodule.UseAt.Client Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = mainmodule.UseAt.Server Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
@@ -351,7 +351,7 @@ Public Class frmWFStepTransitions
             dvAttachTo.lnkAddDoc_OpenLink(sender, Nothing)
 
         Catch ex As Exception
-            If _controlUseAt = GalbeRio.ModMain.UseAt.Client Then
+            If _controlUseAt = mainmodule.UseAt.Client Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = mainmodule.UseAt.Server Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
@@ -367,7 +367,7 @@ Public Class frmWFStepTransitions
             End If
             objEmailDlg.Dispose()
         Catch ex As Exception
-            If _controlUseAt = GalbeRio.ModMain.UseAt.Client Then
+            If _controlUseAt = mainmodule.UseAt.Client Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = mainmodule.UseAt.Server Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
@@ -388,7 +388,7 @@ Public Class frmWFStepTransitions
             cmdSetup.Enabled = chkDigitallySign.Checked
 
         Catch ex As Exception
-            If _controlUseAt = GalbeRio.ModMain.UseAt.Client Then
+            If _controlUseAt = mainmodule.UseAt.Client Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = mainmodule.UseAt.Server Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
@@ -414,7 +414,7 @@ Public Class frmWFStepTransitions
             End If
             Frm.Dispose()
         Catch ex As Exception
-            If _controlUseAt = GalbeRio.ModMain.UseAt.Client Then
+            If _controlUseAt = mainmodule.UseAt.Client Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = mainmodule.UseAt.Server Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
@@ -441,7 +441,7 @@ Public Class frmWFStepTransitions
                 End If
             End If
         Catch ex As Exception
-            If _controlUseAt = GalbeRio.ModMain.UseAt.Client Then
+            If _controlUseAt = mainmodule.UseAt.Client Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = mainmodule.UseAt.Server Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
@@ -455,7 +455,7 @@ Public Class frmWFStepTransitions
             ' the target clears the option.
             chkOnlyAssign.Checked = False
         Catch ex As Exception
-            If _controlUseAt = GalbeRio.ModMain.UseAt.Client Then
+            If _controlUseAt = mainmodule.UseAt.Client Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = mainmodule.UseAt.Server Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
@@ -473,7 +473,7 @@ Public Class frmWFStepTransitions
             End If
             Frm.Dispose()
         Catch ex As Exception
-            If _controlUseAt = GalbeRio.ModMain.UseAt.Client Then
+            If _controlUseAt = mainmodule.UseAt.Client Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = mainmodule.UseAt.Server Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
@@ -485,7 +485,81 @@ Public Class frmWFStepTransitions
         Try
             cmdSetIndex.Enabled = chkSelectIndex.Checked
         Catch ex As Exception
-            If _controlUseAt = GalbeRio.ModMain.UseAt.Client Then
+            If _controlUseAt = mainmodule.UseAt.Client Then
+                WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
+            ElseIf _controlUseAt = mainmodule.UseAt.Server Then
+                WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
+            End If
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Wired in New. Checks the name and target, then writes the dialog back into objStepTrans
+    ''' (the signature and mandatory index are already there) and closes with OK.
+    ''' </summary>
+    Private Sub cmdSave_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Try
+            If txtActionName.Text.Trim = "" Then
+                XtraMessageBox.Show(Me, Message("W18"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                txtActionName.Focus()
+                Exit Sub
+            End If
+            If IsDuplicateTransition() Then
+                XtraMessageBox.Show(Me, String.Format(Message("W1"), My.Resources.Transition), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                txtActionName.Focus()
+                Exit Sub
+            End If
+            If Not chkCompletesWF.Checked AndAlso (lkpMovesToStep.EditValue Is Nothing OrElse lkpMovesToStep.EditValue.ToString = "") Then
+                XtraMessageBox.Show(Me, Message("W19"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                lkpMovesToStep.Focus()
+                Exit Sub
+            End If
+            With objStepTrans
+                .ACTIONNAME = txtActionName.Text.Trim
+                .COMPLETESWF = chkCompletesWF.Checked
+                If .COMPLETESWF Then
+                    .MOVESTOSTEP = ""
+                    .NEXTSTEP = My.Resources.CompletesWF
+                    .STARTNEXTWF = If(lkpNextWorkflow.EditValue Is Nothing, "", lkpNextWorkflow.EditValue.ToString)
+                Else
+                    .MOVESTOSTEP = lkpMovesToStep.EditValue.ToString
+                    .NEXTSTEP = lkpMovesToStep.Text
+                    .STARTNEXTWF = ""
+                End If
+                .ADDNOTIFYTO = dvAttachTo.GetItemList
+                .ADDNOTIFYTONONMEMBER = btnEmail.ToolTip
+                .SUBJECT = txtSubject.Text
+                .MESSAGE = txtMessage.Text
+                .ATTACHWFDOC = chkAttachDoc.Checked
+                .EXTINCLUDEWFDETAILS = chkExtIncludeWf.Checked
+                .REQPASSWORD = chkReqPwd.Checked
+                .PREVENTATTACHDOC = chkPreventAttachment.Checked
+                .TRANSOCCURSWHEN = rdTransOccursWhen.SelectedIndex
+                .PARTICIPANTCOUNT = Convert.ToInt16(spinParticipantCount.EditValue)
+                .ASSIGNTOPREVPARTICIPANT = chkOnlyAssign.Checked
+                If Not chkSelectIndex.Checked Then .MANDATORYINDEX = ""
+                .DIGITALLYSIGN = chkDigitallySign.Checked
+                .REQCOMMENTS = chkReqComments.Checked
+                Dim flg As String = dvTransAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetFlag).Item("TOVALUE").ToString
+                .TRANSFLAGID = If(flg = "", 0, Convert.ToInt32(flg))
+                .TRANSCOPYLOC = dvTransAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.CopyFile).Item("TOVALUE1").ToString
+                .TRANSMOVELOC = dvTransAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.MoveFile).Item("TOVALUE1").ToString
+                .TRANSEXPORT = dvTransAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetExportTo).Item("TOVALUE1").ToString
+                .TRANSDOCNOTES = dvTransAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetDocNotes).Item("TOVALUE").ToString
+                .TransDesc = dvTransAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetDescription).Item("TOVALUE").ToString
+                .TRANSINDEXIDS = dvTransAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetIndex).Item("TOVALUE1").ToString
+                .TRANSINDEXVALUES = dvTransAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetIndex).Item("TOVALUE2").ToString
+                .TransSectionID = dvTransAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetSection).Item("TOVALUE").ToString
+                .TransSecTempID = dvTransAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetSecurity).Item("TOVALUE").ToString
+                .TransLinkLoc = dvTransAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetLink).Item("TOVALUE1").ToString
+                .TransRelateTo = dvTransAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.SetRelation).Item("TOVALUE1").ToString
+                .TransRenameFile = dvTransAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.RenameFile).Item("TOVALUE").ToString
+                .TransEmailTemplate = dvTransAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.EmailTemplate).Item("TOVALUE").ToString
+                .TRANSCONVERTTOPDF = dvTransAction.GetItemDetails(dvWFTransitionActions.dvWFTransitionActions.ActionType.ConvertToPdf).Item("TOVALUE")
+            End With
+            Me.DialogResult = DialogResult.OK
+        Catch ex As Exception
+            If _controlUseAt = mainmodule.UseAt.Client Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = mainmodule.UseAt.Server Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)

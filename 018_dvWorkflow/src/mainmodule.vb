@@ -11,6 +11,8 @@ Public Module mainmodule
     Public Enum UseAt
         Client
         Server
+        ' The Server Manager's name for Server (it sets ControlUseAt to 1 as well).
+        dvServerModule = Server
     End Enum
     Public _controlUseAt As UseAt = UseAt.Client
     Public _ConString As String = ""

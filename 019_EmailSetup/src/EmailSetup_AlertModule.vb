@@ -39,6 +39,7 @@ Public Module EmailSetup_AlertModule
     Enum UseAt
         Client = 0
         Server = 1
+        dvServerModule = Server
     End Enum
     Private Declare Auto Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal procHandle As IntPtr, ByVal min As Integer, ByVal max As Integer) As Boolean
     Public newImage As Icon

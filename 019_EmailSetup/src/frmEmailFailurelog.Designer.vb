@@ -30,8 +30,8 @@ Partial Class FrmEmailFailurelog
         Me.CtrlEmailLog1.ConString = ""
         resources.ApplyResources(Me.CtrlEmailLog1, "CtrlEmailLog1")
         Me.CtrlEmailLog1.IsAdmin = False
-        Me.CtrlEmailLog1.IsUsedAT = EmailLog.ctrlEmailLog.UsedAt.Desktop
-        Me.CtrlEmailLog1.IsUsedFor = EmailLog.ctrlEmailLog.UsedFor.Desktop
+        Me.CtrlEmailLog1.IsUsedAT = EmailLog.ctrlEmailLog.UsedAt.Server
+        Me.CtrlEmailLog1.IsUsedFor = EmailLog.ctrlEmailLog.UsedFor.FailedEmails
         Me.CtrlEmailLog1.Name = "CtrlEmailLog1"
         Me.CtrlEmailLog1.Userid = Nothing
         '

@@ -119,9 +119,9 @@ Public Class dvWFTransitionActions
             ' log; any other UseAt value logs nothing. The same pattern repeats in every catch
             ' block.
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.LogOnAppData, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.LogOnCommonAppData, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -135,9 +135,9 @@ Public Class dvWFTransitionActions
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.LogOnAppData, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.LogOnCommonAppData, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -526,9 +526,9 @@ Public Class dvWFTransitionActions
             '**********************************************Action Master FILL END
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.LogOnAppData, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.LogOnCommonAppData, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -741,9 +741,9 @@ Public Class dvWFTransitionActions
             End Select
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.LogOnAppData, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.LogOnCommonAppData, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -764,9 +764,9 @@ Public Class dvWFTransitionActions
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.LogOnAppData, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.LogOnCommonAppData, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -813,9 +813,9 @@ Public Class dvWFTransitionActions
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.LogOnAppData, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.LogOnCommonAppData, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -830,9 +830,9 @@ Public Class dvWFTransitionActions
             Return gvAction.GetDataRow(aType)
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.LogOnAppData, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.LogOnCommonAppData, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
             Return Nothing
         End Try
@@ -931,9 +931,9 @@ Public Class dvWFTransitionActions
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.LogOnAppData, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.LogOnCommonAppData, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -1037,9 +1037,9 @@ Public Class dvWFTransitionActions
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.LogOnAppData, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.LogOnCommonAppData, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -1068,16 +1068,16 @@ Public Class dvWFTransitionActions
                 End If
             Catch ex As Exception
                 If _controlUseAt = UseAt.Client Then
-                    WriteLogError(LogLocation.LogOnAppData, ex)
+                    WriteLogError(LogLocation.Client, ex)
                 ElseIf _controlUseAt = UseAt.Server Then
-                    WriteLogError(LogLocation.LogOnCommonAppData, ex)
+                    WriteLogError(LogLocation.Server, ex)
                 End If
             End Try
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.LogOnAppData, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.LogOnCommonAppData, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -1147,9 +1147,9 @@ Public Class dvWFTransitionActions
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.LogOnAppData, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.LogOnCommonAppData, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -1319,9 +1319,9 @@ Public Class dvWFTransitionActions
             dt.Dispose()
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.LogOnAppData, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.LogOnCommonAppData, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -1333,9 +1333,9 @@ Public Class dvWFTransitionActions
             gvAction.SetRowCellValue(Convert.ToInt32(6), gvAction.Columns("TOVALUE"), gvAction.GetRowCellValue(Convert.ToInt32(6), gvAction.Columns("TOVALUE")) & e.Item.Tag)
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.LogOnAppData, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.LogOnCommonAppData, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -1346,9 +1346,9 @@ Public Class dvWFTransitionActions
             gvAction.SetRowCellValue(Convert.ToInt32(6), gvAction.Columns("TOVALUE"), "")
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.LogOnAppData, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.LogOnCommonAppData, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub

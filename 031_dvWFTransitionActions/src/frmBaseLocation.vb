@@ -19,7 +19,7 @@ Public Class frmBaseLocation
     Private strProfileId As String
     Private mOpenFor As Openfor
 
-    Sub New(ByVal opFor As dvWFTransitionActions.frmBaseLocation.Openfor, ByVal DVRootNodeName As String, ByVal UserId As String, ByVal DyLoc As String, ByVal PropertyList As String)
+    Sub New(ByVal opFor As frmBaseLocation.Openfor, ByVal DVRootNodeName As String, ByVal UserId As String, ByVal DyLoc As String, ByVal PropertyList As String)
         InitializeComponent()
         Me.mOpenFor = opFor
         Me.DVRootNodeName = DVRootNodeName

@@ -80,12 +80,12 @@ Public Class frmSetIndex
             dtIndex.AcceptChanges()
             Me.DialogResult = Windows.Forms.DialogResult.OK
         Catch ex As Exception
-            ' Errors are logged only when _controlUseAt is Designer or Server; any other value
+            ' Errors are logged only when _controlUseAt is Client or Server; any other value
             ' swallows them. Every handler below repeats this pattern.
-            If _controlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.LocalFile, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.EventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -96,10 +96,10 @@ Public Class frmSetIndex
             ' PROPERTYVALUE stay in the caller's table, and those rows stay marked modified.
             Me.DialogResult = Windows.Forms.DialogResult.Cancel
         Catch ex As Exception
-            If _controlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.LocalFile, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.EventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -116,10 +116,10 @@ Public Class frmSetIndex
                 End If
             End If
         Catch ex As Exception
-            If _controlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.LocalFile, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.EventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
 
@@ -351,10 +351,10 @@ Public Class frmSetIndex
                 End Select
             End If
         Catch ex As Exception
-            If _controlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.LocalFile, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.EventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -386,10 +386,10 @@ Public Class frmSetIndex
                 DynamicMenuIncrement.ShowPopup(btnLocation)
             End If
         Catch ex As Exception
-            If _controlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.LocalFile, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.EventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -472,10 +472,10 @@ Public Class frmSetIndex
                 End With
             End If
         Catch ex As Exception
-            If _controlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.LocalFile, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.EventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -484,10 +484,10 @@ Public Class frmSetIndex
         Try
             Me.Icon = newImage
         Catch ex As Exception
-            If _controlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.LocalFile, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.EventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -561,10 +561,10 @@ Public Class frmSetIndex
                 DynamicMenu.ShowPopup(btnLocation)
             End If
         Catch ex As Exception
-            If _controlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.LocalFile, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.EventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -586,10 +586,10 @@ Public Class frmSetIndex
                 End If
             End If
         Catch ex As Exception
-            If _controlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.LocalFile, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.EventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -622,10 +622,10 @@ Public Class frmSetIndex
                 End If
             End If
         Catch ex As Exception
-            If _controlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.LocalFile, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.EventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -654,10 +654,10 @@ Public Class frmSetIndex
                 End If
             End If
         Catch ex As Exception
-            If _controlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.LocalFile, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.EventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -669,10 +669,10 @@ Public Class frmSetIndex
             gvIndex.SetFocusedRowCellValue(gvIndex.Columns("PROPERTYVALUE"), "")
             gvIndex.SetFocusedRowCellValue(gvIndex.Columns("DTPROPERTYVALUE"), "")
         Catch ex As Exception
-            If _controlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.LocalFile, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.EventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -682,10 +682,10 @@ Public Class frmSetIndex
             gvIndex.SetFocusedRowCellValue(gvIndex.Columns("PROPERTYVALUE"), "")
             gvIndex.SetFocusedRowCellValue(gvIndex.Columns("DTPROPERTYVALUE"), "")
         Catch ex As Exception
-            If _controlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.LocalFile, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.EventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -705,10 +705,10 @@ Public Class frmSetIndex
             ' here is the bar item, but the handler reads gvIndex.ActiveEditor, not the sender.
             repLkpupEdit_ProcessNewValue(sender, New ProcessNewValueEventArgs("<<Num_Incr " & barit.EditValue & ">>"))
         Catch ex As Exception
-            If _controlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.LocalFile, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.EventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -720,10 +720,10 @@ Public Class frmSetIndex
             gvIndex.SetFocusedRowCellValue(gvIndex.Columns("DTPROPERTYVALUE"), "<<Num_Decr " & barit.EditValue & ">>")
             repLkpupEdit_ProcessNewValue(sender, New ProcessNewValueEventArgs("<<Num_Decr " & barit.EditValue & ">>"))
         Catch ex As Exception
-            If _controlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.LocalFile, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.EventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -738,10 +738,10 @@ Public Class frmSetIndex
             gvIndex.SetFocusedRowCellValue(gvIndex.Columns("DTPROPERTYVALUE"), "<<Num_Incr " & barIncNumner.EditValue & ">>")
             repLkpupEdit_ProcessNewValue(sender, New ProcessNewValueEventArgs("<<Num_Incr " & barIncNumner.EditValue & ">>"))
         Catch ex As Exception
-            If _controlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.LocalFile, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.EventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -756,10 +756,10 @@ Public Class frmSetIndex
             gvIndex.SetFocusedRowCellValue(gvIndex.Columns("DTPROPERTYVALUE"), "<<Num_Decr " & barDecNumner.EditValue & ">>")
             repLkpupEdit_ProcessNewValue(sender, New ProcessNewValueEventArgs("<<Num_Decr " & barDecNumner.EditValue & ">>"))
         Catch ex As Exception
-            If _controlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.LocalFile, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.EventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -776,10 +776,10 @@ Public Class frmSetIndex
                 repLkpupEdit_ProcessNewValue(sender, New ProcessNewValueEventArgs("<<Alpha_Incr>>"))
             End If
         Catch ex As Exception
-            If _controlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.LocalFile, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.EventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -796,10 +796,10 @@ Public Class frmSetIndex
                 repLkpupEdit_ProcessNewValue(sender, New ProcessNewValueEventArgs("<<CURRENTUSER>>"))
             End If
         Catch ex As Exception
-            If _controlUseAt = UseAt.Designer Then
-                WriteLogError(LogLocation.LocalFile, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.EventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub

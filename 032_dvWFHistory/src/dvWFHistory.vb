@@ -39,12 +39,18 @@ Public Class dvWFHistory
     Public Enum UseAt
         Client = 0
         Server = 1
+        ' The Server Manager's names for Server.
+        dvServerModule = Server
+        DigitalSignature = Server
     End Enum
 
     Dim ControlUseForMain As HistoryFor
     Public Enum HistoryFor
         Workflow = 0
         SingatureLog = 1
+        ' The Server Manager's names: None for its workflow tab's history, User for its signature log.
+        None = Workflow
+        User = SingatureLog
     End Enum
 
     Public Property ControlUseAt As UseAt
@@ -101,9 +107,9 @@ Public Class dvWFHistory
         Catch ex As Exception
             ' Errors are logged only for Client or Server; any other value logs nothing.
             If ControlUseAt = UseAt.Client Then
-                GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.DVClient, ex)
+                GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.DVServer, ex)
+                GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -116,9 +122,9 @@ Public Class dvWFHistory
             End If
         Catch ex As Exception
             If ControlUseAt = UseAt.Client Then
-                GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.DVClient, ex)
+                GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.DVServer, ex)
+                GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -142,9 +148,9 @@ Public Class dvWFHistory
             End If
         Catch ex As Exception
             If ControlUseAt = UseAt.Client Then
-                GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.DVClient, ex)
+                GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.DVServer, ex)
+                GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
             End If
         End Try
     End Sub

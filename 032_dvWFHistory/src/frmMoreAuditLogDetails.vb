@@ -59,7 +59,7 @@ Public Class frmMoreAuditLogDetails
             If ControlUseAtMain = UseAt.client Then
                 GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server_, ex)
+                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -329,7 +329,7 @@ Public Class frmMoreAuditLogDetails
             If ControlUseAtMain = UseAt.client Then
                 GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server_, ex)
+                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -347,7 +347,7 @@ Public Class frmMoreAuditLogDetails
             If ControlUseAtMain = UseAt.client Then
                 GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server_, ex)
+                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
             End If
         Finally
             view.EndUpdate()
@@ -380,7 +380,7 @@ Public Class frmMoreAuditLogDetails
             If ControlUseAtMain = UseAt.client Then
                 GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server_, ex)
+                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -400,7 +400,7 @@ Public Class frmMoreAuditLogDetails
             If ControlUseAtMain = UseAt.client Then
                 GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server_, ex)
+                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -413,7 +413,7 @@ Public Class frmMoreAuditLogDetails
             If ControlUseAtMain = UseAt.client Then
                 GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server_, ex)
+                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -425,7 +425,7 @@ Public Class frmMoreAuditLogDetails
             If ControlUseAtMain = UseAt.client Then
                 GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server_, ex)
+                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -438,7 +438,7 @@ Public Class frmMoreAuditLogDetails
             If ControlUseAtMain = UseAt.client Then
                 GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server_, ex)
+                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -461,7 +461,7 @@ Public Class frmMoreAuditLogDetails
             If ControlUseAtMain = UseAt.client Then
                 GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server_, ex)
+                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -491,7 +491,7 @@ Public Class frmMoreAuditLogDetails
             If ControlUseAtMain = UseAt.client Then
                 GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server_, ex)
+                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -552,7 +552,7 @@ Public Class frmMoreAuditLogDetails
             If ControlUseAtMain = UseAt.client Then
                 GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server_, ex)
+                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -602,7 +602,7 @@ Public Class frmMoreAuditLogDetails
             If ControlUseAtMain = UseAt.client Then
                 GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server_, ex)
+                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -652,7 +652,7 @@ Public Class frmMoreAuditLogDetails
             If ControlUseAtMain = UseAt.client Then
                 GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server_, ex)
+                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
             End If
         End Try
     End Function
@@ -674,7 +674,7 @@ Public Class frmMoreAuditLogDetails
             If ControlUseAtMain = UseAt.client Then
                 GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server_, ex)
+                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
             End If
         End Try
     End Function
@@ -686,7 +686,7 @@ Public Class frmMoreAuditLogDetails
             If ControlUseAtMain = UseAt.client Then
                 GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server_, ex)
+                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -703,7 +703,7 @@ Public Class frmMoreAuditLogDetails
             If ControlUseAtMain = UseAt.client Then
                 GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server_, ex)
+                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -715,7 +715,7 @@ Public Class frmMoreAuditLogDetails
             If ControlUseAtMain = UseAt.client Then
                 GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server_, ex)
+                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -727,7 +727,7 @@ Public Class frmMoreAuditLogDetails
             If ControlUseAtMain = UseAt.client Then
                 GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server_, ex)
+                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -743,7 +743,7 @@ Public Class frmMoreAuditLogDetails
             If ControlUseAtMain = UseAt.client Then
                 GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server_, ex)
+                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
             End If
         Finally
             gvInstanceMater.EndUpdate()
@@ -759,7 +759,7 @@ Public Class frmMoreAuditLogDetails
             If ControlUseAtMain = UseAt.client Then
                 GalbeRio.WriteLogError(GalbeRio.LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server_, ex)
+                GalbeRio.WriteLogError(GalbeRio.LogLocation.Server, ex)
             End If
         End Try
     End Sub

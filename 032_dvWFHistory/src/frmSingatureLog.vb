@@ -286,6 +286,23 @@ Partial Public Class frmSingatureLog
         End Try
     End Sub
 
+    Private Sub chkUser_Popup(ByVal sender As Object, ByVal e As System.EventArgs)
+        Try
+            ' The open list draws its items through listBox_DrawItem; removed first so a list
+            ' opened again does not get it twice.
+            Dim listBox As DevExpress.XtraEditors.CheckedListBoxControl = GetPopupListBox(sender)
+            If listBox Is Nothing Then Return
+            RemoveHandler listBox.DrawItem, AddressOf listBox_DrawItem
+            AddHandler listBox.DrawItem, AddressOf listBox_DrawItem
+        Catch ex As Exception
+            If ControlUseAtMain = UseAt.client Then
+                WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
+            ElseIf ControlUseAtMain = UseAt.server Then
+                WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
+            End If
+        End Try
+    End Sub
+
     Private Sub listBox_DrawItem(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.ListBoxDrawItemEventArgs)
         Try
 

@@ -111,9 +111,9 @@ Public Class frmWFAuditLog
             openVaultMainNodeName = getDVRootNodeName()
         Catch ex As Exception
             If ControlUseAtMain = UseAt.client Then
-                WriteLogError(, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                WriteLogError(LogLocation.DVReportServices, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -141,9 +141,9 @@ Public Class frmWFAuditLog
         Catch ex As Exception
 
             If ControlUseAtMain = UseAt.client Then
-                WriteLogError(, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                WriteLogError(LogLocation.DVReportServices, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -219,9 +219,9 @@ Public Class frmWFAuditLog
         Catch ex As Exception
 
             If ControlUseAtMain = UseAt.client Then
-                WriteLogError(, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                WriteLogError(LogLocation.DVReportServices, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -475,9 +475,9 @@ Public Class frmWFAuditLog
         Catch ex As Exception
 
             If ControlUseAtMain = UseAt.client Then
-                WriteLogError(, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                WriteLogError(LogLocation.DVReportServices, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         Finally
             ' wdf is still Nothing when the date check exits early or an error occurs before it is
@@ -525,9 +525,26 @@ Public Class frmWFAuditLog
         Catch ex As Exception
 
             If ControlUseAtMain = UseAt.client Then
-                WriteLogError(, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                WriteLogError(LogLocation.DVReportServices, ex)
+                WriteLogError(LogLocation.Server, ex)
+            End If
+        End Try
+    End Sub
+
+    Private Sub chkCmbInitiator_Popup(ByVal sender As Object, ByVal e As System.EventArgs)
+        Try
+            ' The open list draws its items through listBox_DrawItem; removed first so a list
+            ' opened again does not get it twice.
+            Dim listBox As DevExpress.XtraEditors.CheckedListBoxControl = GetPopupListBox(sender)
+            If listBox Is Nothing Then Return
+            RemoveHandler listBox.DrawItem, AddressOf listBox_DrawItem
+            AddHandler listBox.DrawItem, AddressOf listBox_DrawItem
+        Catch ex As Exception
+            If ControlUseAtMain = UseAt.client Then
+                WriteLogError(LogLocation.Client, ex)
+            ElseIf ControlUseAtMain = UseAt.server Then
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -540,9 +557,9 @@ Public Class frmWFAuditLog
         Catch ex As Exception
 
             If ControlUseAtMain = UseAt.client Then
-                WriteLogError(, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                WriteLogError(LogLocation.DVReportServices, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -560,9 +577,9 @@ Public Class frmWFAuditLog
         Catch ex As Exception
 
             If ControlUseAtMain = UseAt.client Then
-                WriteLogError(, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                WriteLogError(LogLocation.DVReportServices, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -618,9 +635,9 @@ Public Class frmWFAuditLog
         Catch ex As Exception
 
             If ControlUseAtMain = UseAt.client Then
-                WriteLogError(, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                WriteLogError(LogLocation.DVReportServices, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -628,7 +645,7 @@ Public Class frmWFAuditLog
 
     Private Sub SimpleButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SimpleButton1.Click
         Try
-            Dim report As New dvWFHistory.rptWFHistory()
+            Dim report As New rptWFHistory()
             Dim dtHistory As DataTable = gdEvents.DataSource
             dtHistory.TableName = "History"
             report.DataSource = dtHistory
@@ -653,9 +670,9 @@ Public Class frmWFAuditLog
         Catch ex As Exception
 
             If ControlUseAtMain = UseAt.client Then
-                WriteLogError(, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                WriteLogError(LogLocation.DVReportServices, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -673,9 +690,9 @@ Public Class frmWFAuditLog
         Catch ex As Exception
 
             If ControlUseAtMain = UseAt.client Then
-                WriteLogError(, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                WriteLogError(LogLocation.DVReportServices, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -694,9 +711,9 @@ Public Class frmWFAuditLog
         Catch ex As Exception
 
             If ControlUseAtMain = UseAt.client Then
-                WriteLogError(, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                WriteLogError(LogLocation.DVReportServices, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -742,9 +759,9 @@ Public Class frmWFAuditLog
         Catch ex As Exception
 
             If ControlUseAtMain = UseAt.client Then
-                WriteLogError(, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                WriteLogError(LogLocation.DVReportServices, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -764,9 +781,9 @@ Public Class frmWFAuditLog
         Catch ex As Exception
 
             If ControlUseAtMain = UseAt.client Then
-                WriteLogError(, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                WriteLogError(LogLocation.DVReportServices, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -778,9 +795,9 @@ Public Class frmWFAuditLog
         Catch ex As Exception
 
             If ControlUseAtMain = UseAt.client Then
-                WriteLogError(, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAtMain = UseAt.server Then
-                WriteLogError(LogLocation.DVReportServices, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub

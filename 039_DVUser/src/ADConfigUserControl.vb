@@ -26,9 +26,9 @@ Public Class ADConfigUserControl
             ' Errors are logged for the Client or Server setup location only. Any other
             ' _controlUseAt value is ignored silently.
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(logLocation.SetupClient, ex)
+                WriteLogError(logLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(logLocation.SetupServer, ex)
+                WriteLogError(logLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -40,9 +40,9 @@ Public Class ADConfigUserControl
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(logLocation.SetupClient, ex)
+                WriteLogError(logLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(logLocation.SetupServer, ex)
+                WriteLogError(logLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -90,9 +90,9 @@ Public Class ADConfigUserControl
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(logLocation.SetupClient, ex)
+                WriteLogError(logLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(logLocation.SetupServer, ex)
+                WriteLogError(logLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -134,9 +134,9 @@ Public Class ADConfigUserControl
             objDB.closeConnection()
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(logLocation.SetupClient, ex)
+                WriteLogError(logLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(logLocation.SetupServer, ex)
+                WriteLogError(logLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -167,9 +167,9 @@ Public Class ADConfigUserControl
             objDB.closeConnection()
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(logLocation.SetupClient, ex)
+                WriteLogError(logLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(logLocation.SetupServer, ex)
+                WriteLogError(logLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -188,9 +188,9 @@ Public Class ADConfigUserControl
             cmdEditADSetting.Enabled = blnValue
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(logLocation.SetupClient, ex)
+                WriteLogError(logLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(logLocation.SetupServer, ex)
+                WriteLogError(logLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -208,9 +208,9 @@ Public Class ADConfigUserControl
             frmADSetting.Dispose()
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(logLocation.SetupClient, ex)
+                WriteLogError(logLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(logLocation.SetupServer, ex)
+                WriteLogError(logLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -254,9 +254,9 @@ Public Class ADConfigUserControl
             objDB.closeConnection()
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(logLocation.SetupClient, ex)
+                WriteLogError(logLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(logLocation.SetupServer, ex)
+                WriteLogError(logLocation.Server, ex)
             End If
         End Try
     End Sub

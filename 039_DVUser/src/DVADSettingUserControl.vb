@@ -53,9 +53,9 @@ Public Class DVADSettingUserControl
             Return MyBase.ProcessCmdKey(msg, keyData)
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then 'Client
-                WriteLogError(LogLocation.LocalEventLog, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then ' Server
-                WriteLogError(LogLocation.ServerEventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Function
@@ -86,9 +86,9 @@ Public Class DVADSettingUserControl
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then 'Client
-                WriteLogError(LogLocation.LocalEventLog, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then ' Server
-                WriteLogError(LogLocation.ServerEventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -103,9 +103,9 @@ Public Class DVADSettingUserControl
 
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then 'Client
-                WriteLogError(LogLocation.LocalEventLog, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then ' Server
-                WriteLogError(LogLocation.ServerEventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -143,9 +143,9 @@ Public Class DVADSettingUserControl
 
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then 'Client
-                WriteLogError(LogLocation.LocalEventLog, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then ' Server
-                WriteLogError(LogLocation.ServerEventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -183,9 +183,9 @@ Public Class DVADSettingUserControl
                 frm.Close()
                 frm.Dispose()
                 If _controlUseAt = UseAt.Client Then 'Client
-                    WriteLogError(LogLocation.LocalEventLog, ex)
+                    WriteLogError(LogLocation.Client, ex)
                 ElseIf _controlUseAt = UseAt.Server Then ' Server
-                    WriteLogError(LogLocation.ServerEventLog, ex)
+                    WriteLogError(LogLocation.Server, ex)
                 End If
                 Return False
             End Try
@@ -194,9 +194,9 @@ Public Class DVADSettingUserControl
             Return True
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then 'Client
-                WriteLogError(LogLocation.LocalEventLog, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then ' Server
-                WriteLogError(LogLocation.ServerEventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
             frm.Close()
             frm.Dispose()
@@ -251,9 +251,9 @@ Public Class DVADSettingUserControl
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then 'Client
-                WriteLogError(LogLocation.LocalEventLog, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then ' Server
-                WriteLogError(LogLocation.ServerEventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -263,9 +263,9 @@ Public Class DVADSettingUserControl
             ParentForm.Close()
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then 'Client
-                WriteLogError(LogLocation.LocalEventLog, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then ' Server
-                WriteLogError(LogLocation.ServerEventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -278,9 +278,9 @@ Public Class DVADSettingUserControl
             getActiveDirSetting()
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then 'Client
-                WriteLogError(LogLocation.LocalEventLog, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then ' Server
-                WriteLogError(LogLocation.ServerEventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -296,9 +296,9 @@ Public Class DVADSettingUserControl
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then 'Client
-                WriteLogError(LogLocation.LocalEventLog, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then ' Server
-                WriteLogError(LogLocation.ServerEventLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub

@@ -110,9 +110,9 @@ Public Class FrmChangePassword
             Me.Close()
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.EventLogger, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.TextLogger, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -123,9 +123,9 @@ Public Class FrmChangePassword
             Me.Close()
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.EventLogger, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.TextLogger, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -148,9 +148,9 @@ Public Class FrmChangePassword
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.EventLogger, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.TextLogger, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -169,9 +169,9 @@ Public Class FrmChangePassword
 
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.EventLogger, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.TextLogger, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub

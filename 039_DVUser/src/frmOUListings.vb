@@ -27,9 +27,9 @@ Public Class frmOUListings
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.WebClient Then
-                ModMain.WriteLogError(ModMain.LogLocation.WindowsAPPclient, ex)
+                ModMain.WriteLogError(ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                ModMain.WriteLogError(ModMain.LogLocation.WindowsAPPserver, ex)
+                ModMain.WriteLogError(ModMain.LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -63,9 +63,9 @@ Public Class frmOUListings
             Me.Close()
         Catch ex As Exception
             If _controlUseAt = UseAt.WebClient Then
-                ModMain.WriteLogError(ModMain.LogLocation.WindowsAPPclient, ex)
+                ModMain.WriteLogError(ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                ModMain.WriteLogError(ModMain.LogLocation.WindowsAPPserver, ex)
+                ModMain.WriteLogError(ModMain.LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -87,9 +87,9 @@ Public Class frmOUListings
             Next
         Catch ex As Exception
             If _controlUseAt = UseAt.WebClient Then
-                ModMain.WriteLogError(ModMain.LogLocation.WindowsAPPclient, ex)
+                ModMain.WriteLogError(ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                ModMain.WriteLogError(ModMain.LogLocation.WindowsAPPserver, ex)
+                ModMain.WriteLogError(ModMain.LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -181,9 +181,9 @@ Public Class frmOUListings
 
         Catch ex As Exception
             If _controlUseAt = UseAt.WebClient Then
-                ModMain.WriteLogError(ModMain.LogLocation.WindowsAPPclient, ex)
+                ModMain.WriteLogError(ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                ModMain.WriteLogError(ModMain.LogLocation.WindowsAPPserver, ex)
+                ModMain.WriteLogError(ModMain.LogLocation.Server, ex)
             End If
         End Try
     End Sub

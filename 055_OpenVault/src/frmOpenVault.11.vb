@@ -106,7 +106,7 @@ Partial Public Class frmOpenvault
                     ' Empty and "-1" tags skip the right check. Any other tag needs LIST right
                     ' before the menu opens.
                     If strTag.Length <> 0 AndAlso strTag.ToString <> "-1" Then
-                        If Not FileFolderRight(strTag, RIGHT.LIST, Nothing) Then
+                        If Not FileFolderRight(strTag, modOpenvault.RIGHT.LIST, Nothing) Then
                             XtraMessageBox.Show(Me, Message("A10"), strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             Exit Sub
                         End If
@@ -362,7 +362,7 @@ Partial Public Class frmOpenvault
             ' come from the first selected item.
             If lvdrfl.SelectedItems.Item(0).Tag.ToString.StartsWith("MW") Then
                 Exit Sub
-            ElseIf Not FileFolderRight(lvdrfl.SelectedItems.Item(0).Tag, RIGHT.READ, Nothing) Then
+            ElseIf Not FileFolderRight(lvdrfl.SelectedItems.Item(0).Tag, modOpenvault.RIGHT.READ, Nothing) Then
                 XtraMessageBox.Show(Me, Message("A10"), strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             Else
@@ -405,7 +405,7 @@ Partial Public Class frmOpenvault
                 ElseIf strShortcut(j).ToUpperInvariant = "SAVESEARCH" Then
                     FillShortCut("Saved Search", "SAVESEARCH", 37)
                     'Check if Folder is reachable
-                ElseIf strShortcut(j).Length = 10 And FileFolderRight(strShortcut(j), RIGHT.READ, Nothing) Then
+                ElseIf strShortcut(j).Length = 10 And FileFolderRight(strShortcut(j), modOpenvault.RIGHT.READ, Nothing) Then
                     If strShortcut(j).Length = 10 Then
                         ' Quotes are doubled so the ID stays inside the SQL literal. Deleted
                         ' folders are excluded. If no row comes back, Rows(0) throws and the Catch

@@ -225,36 +225,36 @@ MoveUpFolder:
                     itemcol.Clear()
                     For intRow As Integer = 0 To ds.Tables(0).Rows.Count - 1
                         ' Rows whose FOLDERID is "FD99999998" are never listed.
-                        If Not ds.Tables(0)(intRow)("FOLDERID") = "FD99999998" Then
+                        If Not ds.Tables(0).Rows(intRow)("FOLDERID") = "FD99999998" Then
                             ' Owners always see their own items; for everyone else the LIST right
                             ' on the item's SEID decides.
-                            If strUserId <> ds.Tables(0)(intRow)("OWNERID") Then
+                            If strUserId <> ds.Tables(0).Rows(intRow)("OWNERID") Then
                                 ' arrIgnoreId remembers SEIDs that already passed the LIST check,
                                 ' so each SEID is evaluated once per click; SEIDs that fail are
                                 ' not remembered and are checked again on every row that carries
                                 ' them.
-                                If Not arrIgnoreId.Contains(ds.Tables(0)(intRow)("SEID")) Then
+                                If Not arrIgnoreId.Contains(ds.Tables(0).Rows(intRow)("SEID")) Then
                                     '    'with list apply rights on each seid(security id)
-                                    Dim clsd As DataRow() = dtsecurity1.Select("SECURITYID='" & ds.Tables(0)(intRow)("SEID") & "'")
-                                    If FileFolderRight(ds.Tables(0)(intRow)("SEID"), ds.Tables(0)(intRow)("OWNERID"), RIGHT.LIST, Nothing, clsd) = False Then
+                                    Dim clsd As DataRow() = dtsecurity1.Select("SECURITYID='" & ds.Tables(0).Rows(intRow)("SEID") & "'")
+                                    If FileFolderRight(ds.Tables(0).Rows(intRow)("SEID"), ds.Tables(0).Rows(intRow)("OWNERID"), modOpenvault.RIGHT.LIST, Nothing, clsd) = False Then
                                         Continue For
                                     Else
-                                        arrIgnoreId.Add(ds.Tables(0)(intRow)("SEID"))
+                                        arrIgnoreId.Add(ds.Tables(0).Rows(intRow)("SEID"))
                                     End If
                                 End If
                             End If
-                            lvItem = New ListViewItem(ds.Tables(0)(intRow)("DFNAME").ToString)
-                            lvItem.ImageIndex = IconArrayMain.IndexOf("AUM" & ds.Tables(0)(intRow)("ICONID"))
-                            lvItem.Tag = ds.Tables(0)(intRow)("FOLDERID").ToString
-                            lvItem.ToolTipText = ds.Tables(0)(intRow)("DFNAME").ToString
-                            lvItem.SubItems.Add(ds.Tables(0)(intRow)("DFDESC").ToString)
+                            lvItem = New ListViewItem(ds.Tables(0).Rows(intRow)("DFNAME").ToString)
+                            lvItem.ImageIndex = IconArrayMain.IndexOf("AUM" & ds.Tables(0).Rows(intRow)("ICONID"))
+                            lvItem.Tag = ds.Tables(0).Rows(intRow)("FOLDERID").ToString
+                            lvItem.ToolTipText = ds.Tables(0).Rows(intRow)("DFNAME").ToString
+                            lvItem.SubItems.Add(ds.Tables(0).Rows(intRow)("DFDESC").ToString)
                             ' The empty size column keeps subitem positions the same as in the
                             ' file listing: SEID at 4, OWNERID at 5 and the id at 6.
                             lvItem.SubItems.Add("")
-                            lvItem.SubItems.Add(ds.Tables(0)(intRow)("MDDATE").ToString)
-                            lvItem.SubItems.Add(ds.Tables(0)(intRow)("SEID").ToString)
-                            lvItem.SubItems.Add(ds.Tables(0)(intRow)("OWNERID").ToString)
-                            lvItem.SubItems.Add(ds.Tables(0)(intRow)("FOLDERID").ToString)
+                            lvItem.SubItems.Add(ds.Tables(0).Rows(intRow)("MDDATE").ToString)
+                            lvItem.SubItems.Add(ds.Tables(0).Rows(intRow)("SEID").ToString)
+                            lvItem.SubItems.Add(ds.Tables(0).Rows(intRow)("OWNERID").ToString)
+                            lvItem.SubItems.Add(ds.Tables(0).Rows(intRow)("FOLDERID").ToString)
                             itemcol.Add(lvItem)
                         End If
                     Next
@@ -305,43 +305,43 @@ MoveUpFolder:
                     lvdrfl.BeginUpdate()
                     itemcol.Clear()
                     For intRow As Integer = 0 To ds.Tables(0).Rows.Count - 1
-                        If strUserId <> ds.Tables(0)(intRow)("OWNERID") Then
-                            If Not arrIgnoreId.Contains(ds.Tables(0)(intRow)("SEID")) Then
+                        If strUserId <> ds.Tables(0).Rows(intRow)("OWNERID") Then
+                            If Not arrIgnoreId.Contains(ds.Tables(0).Rows(intRow)("SEID")) Then
                                 '    'with list apply rights on each seid(security id)
-                                Dim clsd As DataRow() = dtsecurity1.Select("SECURITYID='" & ds.Tables(0)(intRow)("SEID") & "'")
-                                If FileFolderRight(ds.Tables(0)(intRow)("SEID"), ds.Tables(0)(intRow)("OWNERID"), RIGHT.LIST, Nothing, clsd) = False Then
+                                Dim clsd As DataRow() = dtsecurity1.Select("SECURITYID='" & ds.Tables(0).Rows(intRow)("SEID") & "'")
+                                If FileFolderRight(ds.Tables(0).Rows(intRow)("SEID"), ds.Tables(0).Rows(intRow)("OWNERID"), modOpenvault.RIGHT.LIST, Nothing, clsd) = False Then
                                     Continue For
                                 Else
-                                    arrIgnoreId.Add(ds.Tables(0)(intRow)("SEID"))
+                                    arrIgnoreId.Add(ds.Tables(0).Rows(intRow)("SEID"))
                                 End If
                             End If
                         End If
                         ' Folders are always listed; files only when FilterExtension accepts their
                         ' name.
                         If Not (ds.Tables(0).Rows(intRow)("FFID").ToString.StartsWith("FL")) OrElse (FilterExtension(ds.Tables(0).Rows(intRow).Item("FNAME").ToString())) Then
-                            lvItem = New ListViewItem(ds.Tables(0)(intRow)("FNAME").ToString)
-                            lvItem.Tag = ds.Tables(0)(intRow)("FFID").ToString
-                            lvItem.SubItems.Add(ds.Tables(0)(intRow)("FDESC").ToString)
-                            If ds.Tables(0)(intRow)("FFID").ToString.StartsWith("FD") Then
+                            lvItem = New ListViewItem(ds.Tables(0).Rows(intRow)("FNAME").ToString)
+                            lvItem.Tag = ds.Tables(0).Rows(intRow)("FFID").ToString
+                            lvItem.SubItems.Add(ds.Tables(0).Rows(intRow)("FDESC").ToString)
+                            If ds.Tables(0).Rows(intRow)("FFID").ToString.StartsWith("FD") Then
                                 strFileSize = ""
-                                lvItem.ImageIndex = IconArrayMain.IndexOf("AUM" & ds.Tables(0)(intRow)("ICONID"))
+                                lvItem.ImageIndex = IconArrayMain.IndexOf("AUM" & ds.Tables(0).Rows(intRow)("ICONID"))
                             Else
                                 ' Size is shown in KB rounded by CInt, which rounds halves to
                                 ' even: 1536 bytes gives 1.5, shown as "2 KB"; 512 bytes gives
                                 ' 0.5, which becomes 0 and is then shown as "1 KB".
-                                strFileSize = CInt(Val(ds.Tables(0)(intRow)("FSIZE")) / 1024).ToString & " KB"
+                                strFileSize = CInt(Val(ds.Tables(0).Rows(intRow)("FSIZE")) / 1024).ToString & " KB"
                                 If strFileSize.Substring(0, 1) = "0" Then strFileSize = "1 KB"
                                 ' DoEvents lets queued window messages run on each file row while
                                 ' the list is filled.
                                 Application.DoEvents()
-                                lvItem.ImageIndex = GetIconIDX(imgMainList, IO.Path.GetExtension(ds.Tables(0)(intRow)("FNAME").ToString))
+                                lvItem.ImageIndex = GetIconIDX(imgMainList, IO.Path.GetExtension(ds.Tables(0).Rows(intRow)("FNAME").ToString))
                             End If
-                            lvItem.ToolTipText = ds.Tables(0)(intRow)("FNAME").ToString
+                            lvItem.ToolTipText = ds.Tables(0).Rows(intRow)("FNAME").ToString
                             lvItem.SubItems.Add(strFileSize)
-                            lvItem.SubItems.Add(ds.Tables(0)(intRow)("MDDATE").ToString)
-                            lvItem.SubItems.Add(ds.Tables(0)(intRow)("SEID").ToString)
-                            lvItem.SubItems.Add(ds.Tables(0)(intRow)("OWNERID").ToString)
-                            lvItem.SubItems.Add(ds.Tables(0)(intRow)("FFID").ToString)
+                            lvItem.SubItems.Add(ds.Tables(0).Rows(intRow)("MDDATE").ToString)
+                            lvItem.SubItems.Add(ds.Tables(0).Rows(intRow)("SEID").ToString)
+                            lvItem.SubItems.Add(ds.Tables(0).Rows(intRow)("OWNERID").ToString)
+                            lvItem.SubItems.Add(ds.Tables(0).Rows(intRow)("FFID").ToString)
                             itemcol.Add(lvItem)
                         End If
                     Next

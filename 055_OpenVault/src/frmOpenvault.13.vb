@@ -80,7 +80,7 @@ Partial Public Class frmOpenvault
             End If
 
             trvDir.ClearNodes()
-            FillRenraroOnTree()
+            FillDocsvauttOnTree()
             For FCount As Int16 = 0 To strNamePath.Length - 1
                 If FCount = 0 Then
                     ' Only the top level takes its icon from FOLDERSTRUCTURE. Deeper levels use
@@ -154,7 +154,7 @@ Partial Public Class frmOpenvault
             If lvdrfl.SelectedItems.Count = 1 Then
                 If lvdrfl.SelectedItems(0).Tag.ToString.StartsWith("FD") Then
                     If lvdrfl.SelectedItems(0).Selected = True Then
-                        If Not FileFolderRight(lvdrfl.SelectedItems(0).Tag, RIGHT.READ, Nothing) Then
+                        If Not FileFolderRight(lvdrfl.SelectedItems(0).Tag, modOpenvault.RIGHT.READ, Nothing) Then
                             XtraMessageBox.Show(Me, Message("A10"), strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             Exit Sub
                         End If

@@ -102,7 +102,7 @@ Partial Public Class frmOpenvault
 
         Dim intMaximized As Integer
         Try
-            If IntCallFrom = CallFrom.FrmWelcomesearchfolder Then
+            If IntCallFrom = OpenVaultCallFrom.Client Then
                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.upcSearchFolder, FolderSearch)
             End If
 
@@ -326,7 +326,7 @@ Partial Public Class frmOpenvault
                     End If
                     strSText = Replace(strSText, "?", "_")
                     ReplaceSpecialSQLCharacters(strSText)
-                    If IntCallFrom = CallFrom.FrmWelcomesearchfolder Then
+                    If IntCallFrom = OpenVaultCallFrom.Client Then
                         Update_DtFolderSearch(mruSrchFldr)
                     End If
 
@@ -347,7 +347,7 @@ Partial Public Class frmOpenvault
                     ' Value sent for SEARCHFILEFOLDER: ALL gives 0 for a new file and 2 otherwise.
                     ' FOLDER gives 2. FILES gives 1 for a new file and 99 otherwise. Any other
                     ' value gives 99.
-                    If SearchFor = modOpenvault.SearchFor.ALL Then
+                    If SearchFor = modOpenvault.SearchFor.FILESANDFOLDER Then
                         If blnIsNewFile Then
                             sqlValue.Add(0)
                         Else
@@ -369,7 +369,7 @@ Partial Public Class frmOpenvault
                     ' Searching everywhere sends DBNull. Otherwise strWhere is sent, which is the
                     ' focused node's tag only when that tag starts with "FD", and "" in every
                     ' other case.
-                    sqlParameter.Add("FOLDERID") : sqlValue.Add(IIf(LookinFor = modOpenvault.LookInFor.EVERYWHERE, System.DBNull.Value, strWhere)) : sqlParamType.Add(1) : xSqlDbTypeParamType.Add(SqlDbType.Char) : xSizeParamType.Add(1)
+                    sqlParameter.Add("FOLDERID") : sqlValue.Add(IIf(LookinFor = modOpenvault.LookInFor.EVERYWHERE, System.DBNull.Value, strWhere)) : sqlParamType.Add(1) : xSqlDbTypeParamType.Add(SqlDbType.Char) : xSizeParamType.Add(10)
                     sqlParameter.Add("UID") : sqlValue.Add(strUserId) : sqlParamType.Add(1) : xSqlDbTypeParamType.Add(SqlDbType.Char) : xSizeParamType.Add(6)
 
                     Dim dsSearchFolder As DataSet = objDB.storeProcedureDataset("SEARCH_OPENVAULT", sqlParameter, sqlValue, "FOLDER", sqlParamType, xSqlDbTypeParamType, xSizeParamType)
@@ -534,7 +534,7 @@ Partial Public Class frmOpenvault
             End If
             ' On every focus the saved searches are read from user settings and appended to the
             ' drop-down. Existing entries are kept.
-            If IntCallFrom = CallFrom.FrmWelcomesearchfolder Then
+            If IntCallFrom = OpenVaultCallFrom.Client Then
                 FolderSearch = objUserDefaults.GetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.upcSearchFolder, Nothing)
                 FILL_DTFOLDERSEARCH()
                 FillMruFoldersearch(mruSrchFldr)

@@ -109,7 +109,7 @@ Partial Public Class frmOpenvault
                 e.Cancel = False
             End If
         Catch ex As Exception
-            WriteLogError(LogLocation.Both, ex)
+            WriteLogError(LogLocation.Client, ex)
         End Try
     End Sub
 

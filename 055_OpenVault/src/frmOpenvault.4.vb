@@ -205,7 +205,7 @@ Partial Public Class frmOpenvault
 
                     For i As Int32 = 0 To ds.Tables(1).Rows.Count - 1
                         Dim oSrchProfile As New SearchProfile
-                        oSrchProfile.ISearchProfile_SSNO = ""
+                        oSrchProfile.SSNO = ""
                         oSrchProfile.Condition = ds.Tables(1).Rows(i)("CONDITION").ToString()
                         oSrchProfile.Profileid = ds.Tables(1).Rows(i)("PROFILEID").ToString()
                         oSrchProfile.Propertyid = ds.Tables(1).Rows(i)("PROPERTYID").ToString().Trim()
@@ -249,7 +249,7 @@ Partial Public Class frmOpenvault
             ' TYPEOFSEARCH "2" is the full-text search. Its PS_* criteria are copied. Any other
             ' type clears them.
             If ds.Tables(0).Rows(0)("TYPEOFSEARCH") = "2" Then
-                objSearch.CalledFrom = Search.eCalledFrom.Fulltext
+                objSearch.CalledFrom = Search.eCalledFrom.FromSavedSearch
                 objSearch.PS_TEXTINFILE = ds.Tables(0).Rows(0)("PS_TEXTINFILE").ToString()
                 objSearch.PS_CRDTCRITERIA = ds.Tables(0).Rows(0)("PS_CRDTCRITERIA").ToString()
                 objSearch.PS_CRDTVALUE = ds.Tables(0).Rows(0)("PS_CRDTVALUE").ToString()
@@ -289,7 +289,7 @@ Partial Public Class frmOpenvault
                 End If
 
             Else
-                objSearch.CalledFrom = Search.eCalledFrom.SaveSearch
+                objSearch.CalledFrom = Search.eCalledFrom.FromSavedSearch
                 objSearch.PS_DOCID = ""
                 objSearch.PS_TEXTINFILE = ""
                 objSearch.PS_CRDTCRITERIA = ""

@@ -33,7 +33,7 @@ Partial Public Class frmOpenvault : Inherits DevExpress.XtraEditors.XtraForm
             End If
 
         Catch ex As Exception
-            WriteLogError(, ex)
+            WriteLogError(LogLocation.Client, ex)
         End Try
     End Sub
     Public Sub EnableDisableTextbox(ByVal blnStatus As Boolean)

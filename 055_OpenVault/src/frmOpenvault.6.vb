@@ -162,7 +162,7 @@ Partial Public Class frmOpenvault
                     ' empty when SPROFILE is "1".
                     If Not blnhasentry Then
                         Dim srprofile As New JalraVex.SearchProfile
-                        srprofile.ISearchProfile_SSNO = ""
+                        srprofile.SSNO = ""
                         srprofile.Condition = "AND"
                         srprofile.Profileid = lkpProfile.EditValue
                         srprofile.Propertyid = "-99"
@@ -176,7 +176,7 @@ Partial Public Class frmOpenvault
                         For i As Integer = 0 To gvProfile.RowCount - 1
                             If Not gvProfile.GetRowCellValue(i, "PROPERTYVALUE").ToString = "" Then
                                 Dim srprofile As New JalraVex.SearchProfile
-                                srprofile.ISearchProfile_SSNO = ""
+                                srprofile.SSNO = ""
                                 srprofile.Condition = "AND"
                                 srprofile.Profileid = gvProfile.GetRowCellValue(i, "PROFILEID").ToString
                                 srprofile.Propertyid = gvProfile.GetRowCellValue(i, "PROPERTYID").ToString
@@ -208,7 +208,7 @@ Partial Public Class frmOpenvault
                     sr.SPROFILE = "0"
                 End If
                 sr.VERSION = 0
-                sr.CalledFrom = JalraVex.Search.eCalledFrom.OPENVAULT_ADVSEARCH
+                sr.CalledFrom = JalraVex.Search.eCalledFrom.FromOpenvault
 
                 sr.TYPEOFSEARCH = "2"
                 sr.SRCH_IN_CURNT_FOLDER = False
@@ -230,7 +230,7 @@ Partial Public Class frmOpenvault
                         ' Rows whose FFID is FD99999998 are never listed, and the LIST right is
                         ' checked for every other row.
                         If Not ds.Tables(0).Rows(i)("FFID") = "FD99999998" Then
-                            If FileFolderRight(ds.Tables(0).Rows(i)("FFID").ToString, RIGHT.LIST, Nothing) Then
+                            If FileFolderRight(ds.Tables(0).Rows(i)("FFID").ToString, modOpenvault.RIGHT.LIST, Nothing) Then
                                 Dim dr As DataRow = dtSearch.NewRow()
                                 dr("FFID") = ds.Tables(0).Rows(i)("FFID").ToString
                                 dr("FNAME") = ds.Tables(0).Rows(i)("FNAME").ToString
@@ -262,7 +262,7 @@ Partial Public Class frmOpenvault
                     lvdrfl.BeginUpdate()
                     itemcol.Clear()
                     For i As Integer = 0 To dtSearch.Rows.Count - 1
-                        If FileFolderRight(dtSearch.Rows(i)("FFID").ToString, RIGHT.LIST, Nothing) Then
+                        If FileFolderRight(dtSearch.Rows(i)("FFID").ToString, modOpenvault.RIGHT.LIST, Nothing) Then
                             ' Folders are always listed. Files only appear when FilterExtension
                             ' accepts their name.
                             If Not dtSearch.Rows(i)("FFID").ToString.StartsWith("FL") OrElse FilterExtension(dtSearch.Rows(i)("FNAME").ToString) Then
@@ -300,7 +300,7 @@ Partial Public Class frmOpenvault
                     lvdrfl.Items.AddRange(itemcol.ToArray)
                     lvdrfl.EndUpdate()
                     trvDir.ClearNodes()
-                    FillRenraroOnTree()
+                    FillDocsvauttOnTree()
                     btnUp.Enabled = False
                     ' The entry at index 1 is replaced by the focused node after the tree refill.
                     ' RemoveAt throws if the combo holds fewer than two items.
@@ -338,7 +338,7 @@ Partial Public Class frmOpenvault
                 ' denied LIST right resets it to mainNodeName. OpenSubKey returns Nothing when the
                 ' key is absent, and the caught exception then ends the click.
                 If lvdrfl.SelectedItems.Count > 0 Then
-                    If Not FileFolderRight(lvdrfl.SelectedItems(0).Tag, RIGHT.LIST, Nothing) Then
+                    If Not FileFolderRight(lvdrfl.SelectedItems(0).Tag, modOpenvault.RIGHT.LIST, Nothing) Then
                         XtraMessageBox.Show(Me, Message("A10"), strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         Dim regKey3 As RegistryKey
                         regKey3 = Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", True)
@@ -349,7 +349,7 @@ Partial Public Class frmOpenvault
                     ' selected item's ID is stored with a leading backslash.
                     Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", True).SetValue("OpenVault", IIf((strfolid <> ""), strfolid, "\" + lvdrfl.SelectedItems(0).Tag))
                 ElseIf strfolid <> "" Then
-                    If Not FileFolderRight(strfolid.Substring(strfolid.LastIndexOf("\") + 1), RIGHT.LIST, Nothing) Then
+                    If Not FileFolderRight(strfolid.Substring(strfolid.LastIndexOf("\") + 1), modOpenvault.RIGHT.LIST, Nothing) Then
                         XtraMessageBox.Show(Me, Message("A10"), strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         Dim regKey3 As RegistryKey
                         regKey3 = Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", True)
@@ -370,7 +370,7 @@ Partial Public Class frmOpenvault
                 If (btnOk.Text = My.Resources.Button_SaveHotkey) Then
                     If (trvDir.FocusedNode.Item(0).ToString = mainNodeName) Then
                         If lvdrfl.SelectedItems.Count > 0 Then
-                            If Not FileFolderRight(lvdrfl.SelectedItems(0).Tag.ToString, RIGHT.NEWFILE, Nothing) Then
+                            If Not FileFolderRight(lvdrfl.SelectedItems(0).Tag.ToString, modOpenvault.RIGHT.NEWFILE, Nothing) Then
                                 XtraMessageBox.Show(Me, Message("A10"), strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Warning)
 
                                 Exit Sub
@@ -379,7 +379,7 @@ Partial Public Class frmOpenvault
                         End If
                     Else
                         If trvDir.FocusedNode.Tag.ToString.StartsWith("FD") Then
-                            If Not FileFolderRight(trvDir.FocusedNode.Tag.ToString, RIGHT.NEWFILE, Nothing) Then
+                            If Not FileFolderRight(trvDir.FocusedNode.Tag.ToString, modOpenvault.RIGHT.NEWFILE, Nothing) Then
                                 XtraMessageBox.Show(Me, Message("A10"), strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                                 Exit Sub
                             End If

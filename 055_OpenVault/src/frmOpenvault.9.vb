@@ -43,7 +43,7 @@ Partial Public Class frmOpenvault
             If lvdrfl.SelectedItems.Count > 0 Then
                 imgIdx = lvdrfl.SelectedItems(0).ImageIndex
             End If
-            If FileFolderRight(flid, RIGHT.LIST, Nothing) Then
+            If FileFolderRight(flid, modOpenvault.RIGHT.LIST, Nothing) Then
 
                 ' The id is appended only when the id path does not already end with it. A repeat
                 ' call for the same folder therefore leaves the path unchanged.
@@ -143,7 +143,7 @@ Partial Public Class frmOpenvault
                                 ' check.
                                 If Not (ffadded.Contains(dsfolfil.Tables(0).Rows(cnt).Item("SEID"))) Then
                                     drf = dtSecurity.Select("SECURITYID='" & dsfolfil.Tables(0).Rows(cnt).Item("SEID") & "'")
-                                    If Not FileFolderRight(CStr(dsfolfil.Tables(0).Rows(cnt).Item("SEID")), CStr(dsfolfil.Tables(0).Rows(cnt).Item("OWNERID")), RIGHT.LIST, Nothing, drf) Then
+                                    If Not FileFolderRight(CStr(dsfolfil.Tables(0).Rows(cnt).Item("SEID")), CStr(dsfolfil.Tables(0).Rows(cnt).Item("OWNERID")), modOpenvault.RIGHT.LIST, Nothing, drf) Then
                                         Continue For
                                     End If
                                     ffadded.Add(dsfolfil.Tables(0).Rows(cnt).Item("SEID"))
@@ -218,7 +218,7 @@ Partial Public Class frmOpenvault
                             If Not (ffadded.Contains(dsfolfil.Tables(0).Rows(cnt).Item("SEID"))) Then
                                 Dim drf() As DataRow
                                 drf = dtSecurity.Select("SECURITYID='" & dsfolfil.Tables(0).Rows(cnt).Item("SEID") & "'")
-                                If Not FileFolderRight(CStr(dsfolfil.Tables(0).Rows(cnt).Item("SEID")), CStr(dsfolfil.Tables(0).Rows(cnt).Item("OWNERID")), RIGHT.LIST, Nothing, drf) Then
+                                If Not FileFolderRight(CStr(dsfolfil.Tables(0).Rows(cnt).Item("SEID")), CStr(dsfolfil.Tables(0).Rows(cnt).Item("OWNERID")), modOpenvault.RIGHT.LIST, Nothing, drf) Then
                                     Continue For
                                 End If
                                 ffadded.Add(dsfolfil.Tables(0).Rows(cnt).Item("SEID"))
@@ -327,7 +327,7 @@ Partial Public Class frmOpenvault
                 Dim NODEID As String = Me.trvDir.FocusedNode.Item(1)
                 Dim flname As String = Me.trvDir.FocusedNode.Item(2)
                 'Check Create right on Folder Permission
-                If FileFolderRight(NODEID.Substring(NODEID.LastIndexOf("\") + 1), RIGHT.NEWFOLDER, Nothing) Then
+                If FileFolderRight(NODEID.Substring(NODEID.LastIndexOf("\") + 1), modOpenvault.RIGHT.NEWFOLDER, Nothing) Then
                     RaiseEvent NewCabinetFolder(True, CStr(Me.trvDir.FocusedNode.Tag))
                     ' blndra must be True only around this call, so the list is refreshed without
                     ' a second tree node. FillDrawerFolders catches its own errors, so the reset

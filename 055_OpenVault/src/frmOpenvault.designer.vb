@@ -6,9 +6,9 @@ Partial Class frmOpenvault
     Private blndra As Boolean = True
     Private strfolid As String = ""
     Private strnamepath As String = ""
-    Private arrIDPath As New ArrayList()
-    Private arrNamePath As New ArrayList()
-    Private blnfile As Boolean = True
+    Public arrIDPath As New ArrayList()
+    Public arrNamePath As New ArrayList()
+    Public blnfile As Boolean = True
     Private blnDoubleClick As Boolean = False
     Private strbtnokCaptionPrev As String = ""
     Private winSize(5) As String

@@ -99,7 +99,7 @@ Namespace MelranexWorkflow
 
         Public Function SaveWorkflow(ByVal mode As SaveMode, ByRef objWF As Workflow) As Boolean
             Try
-                If mode = SaveMode.Insert AndAlso (objWF.WFID & "") = "" Then objWF.WFID = NextID("WFMASTER", "WFID", "WF", 8)
+                If mode = SaveMode.Insert AndAlso ((objWF.WFID & "") = "" OrElse objWF.WFID = "-1") Then objWF.WFID = NextID("WFMASTER", "WFID", "WF", 8)
                 If mode = SaveMode.Delete Then
                     Execute("DELETE FROM WFSTEPTRANSITIONS WHERE STEPID IN (SELECT STEPID FROM WFSTEPS WHERE WFID=@WFID)", "WFID", objWF.WFID)
                     Execute("DELETE FROM WFSTEPS WHERE WFID=@WFID", "WFID", objWF.WFID)

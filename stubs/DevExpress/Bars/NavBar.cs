@@ -153,6 +153,8 @@ namespace DevExpress.XtraNavBar
         public NavBarControl() { Groups = new NavBarGroupCollection(this); Items = new NavItemCollection(this); AutoScroll = true; BackColor = SystemColors.Window; }
         public NavBarGroupCollection Groups { get; }
         public NavItemCollection Items { get; }
+        public bool ExpandGroups { get; set; } = true;
+        public ExpandElementMode ExpandElementMode { get; set; }
         public NavBarGroup ActiveGroup { get => active ?? (Groups.Count > 0 ? Groups[0] : null); set { active = value; if (value != null) value.Expanded = true; Rebuild(); } }
         public NavBarItemLink SelectedLink { get => selected; set { selected = value; Rebuild(); } }
         NavBarItemLink selected;

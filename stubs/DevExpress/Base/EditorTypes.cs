@@ -39,6 +39,15 @@ namespace DevExpress.XtraEditors.Mask
 
 namespace DevExpress.XtraEditors.Controls
 {
+    public static class ByteImageConverter
+    {
+        public static byte[] ToByteArray(System.Drawing.Image image, System.Drawing.Imaging.ImageFormat format)
+        {
+            if (image == null) return null;
+            using (var ms = new System.IO.MemoryStream()) { image.Save(ms, format); return ms.ToArray(); }
+        }
+    }
+
     public enum BorderStyles { Default, NoBorder, Simple, Flat, HotFlat, UltraFlat, Style3D, Office2003 }
     public enum ButtonPredefines { Glyph, Ellipsis, Combo, DropDown, Clear, Delete, OK, Close, Plus, Minus, Redo, Undo, Search, Left, Right, Up, Down, SpinUp, SpinDown, SpinLeft, SpinRight, Separator }
     public enum TextEditStyles { Standard, DisableTextEditor, HideTextEditor }
@@ -100,6 +109,8 @@ namespace DevExpress.XtraEditors.Controls
     {
         internal event EventHandler Changed;
         internal bool Touched;
+        internal Action Defaults;
+        public new EditorButton this[int index] { get { if (!Touched) Defaults?.Invoke(); return base[index]; } set => base[index] = value; }
         internal void Refresh() => Changed?.Invoke(this, EventArgs.Empty);
         public void AddRange(EditorButton[] buttons) { foreach (var b in buttons) Add(b); }
         public EditorButton Add(ButtonPredefines kind) { var b = new EditorButton(kind); Add(b); return b; }

@@ -130,7 +130,7 @@ namespace DevExpress.XtraEditors.Repository
     public class RepositoryItemButtonEdit : RepositoryItemTextEdit
     {
         TextEditStyles style;
-        public RepositoryItemButtonEdit() { Buttons.Changed += (s, e) => OwnerEdit?.OnPropertiesChanged(); }
+        public RepositoryItemButtonEdit() { Buttons.Changed += (s, e) => OwnerEdit?.OnPropertiesChanged(); Buttons.Defaults = EnsureDefaults; }
         internal override void EnsureDefaults() { if (!Buttons.Touched) foreach (var k in DefaultButtons) Buttons.Add(new EditorButton(k)); }
         internal virtual ButtonPredefines[] DefaultButtons => new[] { ButtonPredefines.Ellipsis };
         public EditorButtonCollection Buttons { get; } = new EditorButtonCollection();

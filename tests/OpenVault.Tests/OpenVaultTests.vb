@@ -1,0 +1,164 @@
+Imports System.Reflection
+Imports DevExpress.XtraNavBar
+Imports Microsoft.Win32
+Imports OpenVault
+
+<Collection("db")>
+Public Class OpenVaultTests
+    Public Sub New(fx As SqlServerFixture)
+    End Sub
+
+    ' The picker as its client hosts (006, 024, 034, 039) create it, for user bob.
+    Private Shared Function Open(ByVal flag As String) As frmOpenvault
+        Dim f As New frmOpenvault("UR0002", flag, "", False, "*.msg", "DV", False, frmOpenvault.OpenVaultCallFrom.Client)
+        ' The registry's DBpwd is decrypted with the product's placeholder key, which gives no password and so no
+        ' connection; the test hands the form the connection the registry names.
+        GetType(frmOpenvault).Assembly.GetType("OpenVault.modOpenvault").GetField("objDB").SetValue(Nothing, New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString))
+        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    Private Shared Function Find(Of T As Control)(ByVal f As Form, ByVal name As String) As T
+        Return CType(f.Controls.Find(name, True)(0), T)
+    End Function
+
+    Private Shared Sub Nav(ByVal f As Form, ByVal tag As String)
+        For Each item As NavBarItem In Find(Of NavBarControl)(f, "NavBarControl1").Items
+            If CStr(item.Tag) = tag Then item.Links(0).PerformClick()
+        Next
+    End Sub
+
+    Private Shared Sub Handler(ByVal f As Form, ByVal name As String)
+        GetType(frmOpenvault).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f, EventArgs.Empty})
+    End Sub
+
+    Private Shared Function Items(ByVal f As Form) As String()
+        Return Find(Of ListView)(f, "lvdrfl").Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray
+    End Function
+
+    ' Selects the named entry; Open also goes into it, as a double-click does.
+    Private Shared Sub Pick(ByVal f As Form, ByVal text As String, Optional ByVal open As Boolean = False)
+        For Each i As ListViewItem In Find(Of ListView)(f, "lvdrfl").Items
+            i.Selected = (i.Text = text)
+        Next
+        If open Then Handler(f, "lvdrfl_DoubleClick")
+    End Sub
+
+    <Fact>
+    Public Sub PicksAFolderAndReturnsItsIdAndNamePath()
+        Dim f As frmOpenvault = Open("QSEARCH")
+        Nav(f, "DV")
+        Assert.Equal({"Cabinet"}, Items(f))
+        Pick(f, "Cabinet", True)
+        Assert.Equal({"Invoices"}, Items(f))
+        Pick(f, "Invoices")
+        f.btnOk.PerformClick()
+        Assert.Equal(DialogResult.OK, f.DialogResult)
+        Assert.Equal({"FD00000001\FD00000002"}, f.arrIDPath.ToArray)
+        Assert.Equal({"Repository\Cabinet\Invoices"}, f.arrNamePath.ToArray)
+        f.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub PicksFilesAndRefusesAFolderWhereFilesAreAsked()
+        Dim f As frmOpenvault = Open("ONLYFILES")
+        Nav(f, "DV")
+        Pick(f, "Cabinet", True)
+        Pick(f, "Invoices")
+        Using b As New Boxes
+            f.btnOk.PerformClick()
+            Assert.Equal({Boxes.Msg("A8")}, b.Texts)
+        End Using
+        Assert.Equal(DialogResult.None, f.DialogResult)
+        Pick(f, "Invoices", True)
+        Pick(f, "march.pdf")
+        f.btnOk.PerformClick()
+        Assert.Equal(DialogResult.OK, f.DialogResult)
+        Assert.EndsWith("FD00000002\FL00000001", CStr(f.arrIDPath(0)))
+        Assert.Equal("Repository\Cabinet\Invoices\march.pdf", f.arrNamePath(0))
+        f.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub SearchesByName()
+        Dim f As frmOpenvault = Open("ONLYFILES")
+        Nav(f, "SEARCH")
+        Dim content As DataTable = CType(Find(Of DevExpress.XtraGrid.GridControl)(f, "gdContentSearch").DataSource, DataTable)
+        content.Select("ID='DV0001'")(0)("VALUE") = "march"
+        f.btnOk.PerformClick()
+        Assert.Equal({"march.pdf"}, Items(f))
+        f.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub QuickSearchListsMatchingNamesWithTheirPath()
+        Dim f As frmOpenvault = Open("ONLYFILES")
+        Nav(f, "DV")
+        Dim box As DevExpress.XtraEditors.MRUEdit = Find(Of DevExpress.XtraEditors.MRUEdit)(f, "mruSrchFldr")
+        box.Text = "MARCH"
+        GetType(frmOpenvault).GetMethod("mruSrchFldr_ButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {box, New DevExpress.XtraEditors.Controls.ButtonPressedEventArgs(box.Properties.Buttons(0))})
+        Dim item As ListViewItem = Find(Of ListView)(f, "lvdrfl").Items(0)
+        Assert.Equal({"march.pdf", "Cabinet\Invoices"}, {item.Text, item.SubItems(7).Text})
+        f.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub DatePopupSetsTheCriterionOfASearchRow()
+        Dim f As frmOpenvault = Open("ONLYFILES")
+        Nav(f, "SEARCH")
+        Dim grid As DevExpress.XtraGrid.GridControl = Find(Of DevExpress.XtraGrid.GridControl)(f, "gdContentSearch")
+        Dim view As DevExpress.XtraGrid.Views.Grid.GridView = CType(grid.MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+        view.FocusedRowHandle = 1
+        Dim popup As DevExpress.XtraEditors.PopupContainerEdit = CType(grid.RepositoryItems.OfType(Of DevExpress.XtraEditors.Repository.RepositoryItemPopupContainerEdit).First.CreateEditor(), DevExpress.XtraEditors.PopupContainerEdit)
+        f.Controls.Add(popup)
+        popup.ShowPopup()
+        Dim pnl As Control = popup.Properties.PopupControl
+        CType(pnl.Controls(0), DevExpress.XtraEditors.LookUpEdit).EditValue = ">"
+        CType(pnl.Controls(1), DevExpress.XtraEditors.DateEdit).EditValue = New Date(2026, 3, 1)
+        popup.ClosePopup()
+        Dim row As DataRow = CType(grid.DataSource, DataTable).Rows(1)
+        Assert.Equal({"DV0005", ">", "2026-03-01"}, {row("ID"), row("CRITERIA"), row("VALUE1")})
+        f.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub SavedSearchWithCriteriaShownFillsTheSearchPanel()
+        Dim f As frmOpenvault = Open("ONLYFILES")
+        Nav(f, "SAVESEARCH")
+        Handler(f, "gvSaveSearch_DoubleClick")
+        Assert.True(Find(Of Control)(f, "pnlProfileSearch").Visible)
+        Dim content As DataTable = CType(Find(Of DevExpress.XtraGrid.GridControl)(f, "gdContentSearch").DataSource, DataTable)
+        Assert.Equal("march", content.Select("ID='DV0001'")(0)("VALUE"))
+        Dim created As DataRow = content.Select("ID='DV0005'")(0)
+        Assert.Equal({">", "2020-01-01"}, {created("CRITERIA"), created("VALUE1")})
+        f.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub MyWorkspaceListsFavouritesAndRecentFiles()
+        Dim f As frmOpenvault = Open("RELATION")
+        Nav(f, "MW")
+        Assert.Equal({"Invoices"}, Items(f))
+        Nav(f, "RECENT")
+        Assert.Equal({"march.pdf"}, Items(f))
+        f.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub KeepsAShortcutOnceInTheRegistry()
+        Dim f As frmOpenvault = Open("QSEARCH")
+        Nav(f, "DV")
+        Pick(f, "Cabinet")
+        Handler(f, "btnCreateLink_Click")
+        Dim shortcuts As String = CStr(Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB").GetValue("shortcut"))
+        Assert.EndsWith("@FD00000001", shortcuts)
+        Using b As New Boxes
+            Handler(f, "btnCreateLink_Click")
+            Assert.Equal({Boxes.Msg("A1")}, b.Texts)
+        End Using
+        Assert.Equal(shortcuts, Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB").GetValue("shortcut"))
+        f.Dispose()
+    End Sub
+End Class
