@@ -1,3 +1,41 @@
--- Default eForms of a new database. None ship with this version: the eForm tables start empty.
+-- Default rows of a new database: its eForms (none ship with this version: the eForm tables start empty) and,
+-- below, the administrator, the settings rows and the other rows the parts read at start. Run by setup after DVSBPROC.sql.
 USE [DVSB]
+GO
+
+-- ==== The other default rows of a new database ====
+
+-- 014: the administrator and the administrators group (frmLogin admits members of GR0001 only); setup sets the
+-- password afterwards (UPDATE USERMASTER SET PASSWARD=@PASSWARD WHERE USERID='UR0001').
+INSERT INTO GROUPMASTER (GROUPID, GROUPNAME) VALUES ('GR0001', 'Administrators')
+GO
+INSERT INTO USERMASTER (USERID, USERNAME, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN)
+VALUES ('UR0001', 'ADMIN', '1', 1, 0, 0, 0)
+GO
+INSERT INTO USERGROUP (GROUPID, USERID) VALUES ('GR0001', 'UR0001')
+GO
+-- 014: the one row of suite-wide settings.
+INSERT INTO SETTING (SR_NO, COMPANYNAME) VALUES (1, '')
+GO
+-- 039: AD sign-in off.
+INSERT INTO ADSETTINGS (ADENABLED) VALUES (0)
+GO
+-- Tags read at start: NFR (014 frmLogin), EFORMS (014 IsRegister updates it), ROOTNODE (the vault's root node: 055's
+-- tree and look-in box, 014, 039), OUQUERY (039).
+INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('NFR', 'FALSE')
+INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('EFORMS', '')
+INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('ROOTNODE', 'Repository')
+INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('OUQUERY', '-1')
+GO
+-- 019: the mail account and alert settings (TAGCATEGORY 0) that RefreshEmailAlertFlags and the services read. A fresh
+-- install has no mail account (SMTPHOST empty keeps alerts off) and uses classic SMTP; booleans are stored as the text
+-- Convert.ToBoolean reads.
+INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL, TAGPARAM, TAGCATEGORY) VALUES
+    ('SMTPHOST', '', NULL, 0), ('SMTPPORTNO', '25', NULL, 0), ('SMTPUSERNAME', '', NULL, 0), ('SMTPPWD', '', NULL, 0),
+    ('ENABLEDSSL', 'False', NULL, 0), ('SENDEREMAIL', '', NULL, 0), ('SENDERNAME', '', NULL, 0), ('EMAILTO', '', NULL, 0),
+    ('ENABLEEMAILALERT', 'False', NULL, 0), ('SMTPDISPLAYNAME', '', NULL, 0), ('CLIENTSIDEALERT', 'False', NULL, 0),
+    ('EMAILCHECKFREQ', '5', NULL, 0), ('DISABLEONBEHALF', 'False', NULL, 0), ('MAILSERVERTYPE', '1', NULL, 0),
+    ('OAUTH2DATA', '', NULL, 0), ('OAUTH2CONNECTED', 'False', NULL, 0), ('APPCLIENTID', '', NULL, 0),
+    ('APPCLIENTPSWD', '', NULL, 0), ('SCHDBKP', 'False', 'False', 0), ('SERVICEDOWN', 'False', NULL, 0),
+    ('DOCEXPORT', 'False', '100', 0)
 GO

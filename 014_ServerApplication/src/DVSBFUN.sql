@@ -135,3 +135,297 @@ BEGIN
     RETURN @RESULT
 END
 GO
+
+-- ==== 055 OpenVault ====
+
+-- "IDPATH>NAMEPATH" of a file or folder, from its cabinet down, e.g. 'FD00000001\FD00000002>Cabinet\Folder'; NULL
+-- when it (or a folder above it) is missing, or deleted and STATE is 'N'.
+CREATE FUNCTION DBO.ABSOLUTENAMEPATH (@ID VARCHAR(10), @STATE CHAR(1))
+RETURNS NVARCHAR(MAX)
+AS
+BEGIN
+    DECLARE @IDS NVARCHAR(MAX), @NAMES NVARCHAR(MAX), @CUR VARCHAR(10), @NAME NVARCHAR(255), @PARENT VARCHAR(10), @DEPTH INT
+    SET @CUR = @ID
+    SET @DEPTH = 0
+    IF @ID LIKE 'FL%'
+    BEGIN
+        SELECT @NAME = FILENAME, @PARENT = FOLDERID FROM CONTAINER WHERE FILEID = @ID AND (@STATE <> 'N' OR FILEDELETEFLAG = 'N')
+        IF @NAME IS NULL RETURN NULL
+        SET @IDS = @ID
+        SET @NAMES = @NAME
+        SET @CUR = @PARENT
+    END
+    WHILE @CUR IS NOT NULL AND @CUR <> '0' AND @DEPTH < 100
+    BEGIN
+        SET @NAME = NULL
+        SET @PARENT = NULL
+        SELECT @NAME = FOLDERNAME, @PARENT = FOLDERHEADER FROM FOLDERSTRUCTURE WHERE FOLDERID = @CUR AND (@STATE <> 'N' OR FOLDERDELETEFLAG = 'N')
+        IF @NAME IS NULL RETURN NULL
+        SET @IDS = CASE WHEN @IDS IS NULL THEN @CUR ELSE @CUR + '\' + @IDS END
+        SET @NAMES = CASE WHEN @NAMES IS NULL THEN @NAME ELSE @NAME + '\' + @NAMES END
+        SET @CUR = @PARENT
+        SET @DEPTH = @DEPTH + 1
+    END
+    IF @IDS IS NULL RETURN NULL
+    RETURN @IDS + '>' + @NAMES
+END
+GO
+
+-- The name path part of ABSOLUTENAMEPATH ('Cabinet\Folder').
+CREATE FUNCTION DBO.NAMEPATH (@ID VARCHAR(10), @STATE CHAR(1))
+RETURNS NVARCHAR(MAX)
+AS
+BEGIN
+    DECLARE @P NVARCHAR(MAX)
+    SET @P = DBO.ABSOLUTENAMEPATH(@ID, @STATE)
+    IF @P IS NULL RETURN NULL
+    RETURN SUBSTRING(@P, CHARINDEX('>', @P) + 1, LEN(@P))
+END
+GO
+
+-- 'T' when the file or folder exists and is not deleted, else 'F'.
+CREATE FUNCTION DBO.ISFILEFOLDEREXIST (@ID VARCHAR(10))
+RETURNS CHAR(1)
+AS
+BEGIN
+    IF EXISTS (SELECT 1 FROM FOLDERSTRUCTURE WHERE FOLDERID = @ID AND FOLDERDELETEFLAG = 'N') RETURN 'T'
+    IF EXISTS (SELECT 1 FROM CONTAINER WHERE FILEID = @ID AND FILEDELETEFLAG = 'N') RETURN 'T'
+    RETURN 'F'
+END
+GO
+
+-- ==== 056 ProfileProperty ====
+
+-- The users and groups a user/group index offers. TAGS is the index's DYNAMIC_TAGS: 'all users♠all groups♠chosen♠'
+-- (True/False each) followed by the chosen user and group ids, each ended by '♠'.
+CREATE FUNCTION DBO.IDX_USERGROUP_STRING (@TAGS NVARCHAR(MAX))
+RETURNS @T TABLE (ID CHAR(6), NAME NVARCHAR(255))
+AS
+BEGIN
+    DECLARE @USERS NVARCHAR(10), @GROUPS NVARCHAR(10), @CHOSEN NVARCHAR(10), @P INT, @ID NVARCHAR(50)
+    SET @TAGS = @TAGS + N'♠♠♠'
+    SET @P = CHARINDEX(N'♠', @TAGS)
+    SET @USERS = SUBSTRING(@TAGS, 1, @P - 1)
+    SET @TAGS = SUBSTRING(@TAGS, @P + 1, LEN(@TAGS))
+    SET @P = CHARINDEX(N'♠', @TAGS)
+    SET @GROUPS = SUBSTRING(@TAGS, 1, @P - 1)
+    SET @TAGS = SUBSTRING(@TAGS, @P + 1, LEN(@TAGS))
+    SET @P = CHARINDEX(N'♠', @TAGS)
+    SET @CHOSEN = SUBSTRING(@TAGS, 1, @P - 1)
+    SET @TAGS = SUBSTRING(@TAGS, @P + 1, LEN(@TAGS))
+    IF @USERS = 'True'
+        INSERT INTO @T (ID, NAME) SELECT USERID, ISNULL(FULLNAME, USERNAME) FROM USERMASTER WHERE ISNULL(DELFLAG, 'N') = 'N'
+    IF @GROUPS = 'True'
+        INSERT INTO @T (ID, NAME) SELECT GROUPID, GROUPNAME FROM GROUPMASTER
+    IF @CHOSEN = 'True'
+    BEGIN
+        SET @P = CHARINDEX(N'♠', @TAGS)
+        WHILE @P > 1
+        BEGIN
+            SET @ID = SUBSTRING(@TAGS, 1, @P - 1)
+            IF NOT EXISTS (SELECT 1 FROM @T WHERE ID = @ID)
+            BEGIN
+                INSERT INTO @T (ID, NAME) SELECT USERID, ISNULL(FULLNAME, USERNAME) FROM USERMASTER WHERE USERID = @ID
+                INSERT INTO @T (ID, NAME) SELECT GROUPID, GROUPNAME FROM GROUPMASTER WHERE GROUPID = @ID
+            END
+            SET @TAGS = SUBSTRING(@TAGS, @P + 1, LEN(@TAGS))
+            SET @P = CHARINDEX(N'♠', @TAGS)
+        END
+    END
+    RETURN
+END
+GO
+
+-- ==== 031 dvWFTransitionActions ====
+
+-- The names of the comma-separated index ids, comma-separated in the same order ('' for an id no longer in
+-- PROPERTIES, so positions stay paired with the stored values); '-1' when no id is given.
+CREATE FUNCTION DBO.WF_GETINDEXNAMELIST (@IDS NVARCHAR(MAX))
+RETURNS NVARCHAR(MAX)
+AS
+BEGIN
+    DECLARE @RESULT NVARCHAR(MAX), @REST NVARCHAR(MAX), @ID NVARCHAR(255), @NAME NVARCHAR(255), @POS INT, @COUNT INT
+    SET @REST = LTRIM(RTRIM(ISNULL(@IDS, '')))
+    IF @REST = '' RETURN '-1'
+    SET @RESULT = ''
+    SET @COUNT = 0
+    WHILE LEN(@REST) > 0
+    BEGIN
+        SET @POS = CHARINDEX(',', @REST)
+        IF @POS = 0
+        BEGIN
+            SET @ID = LTRIM(RTRIM(@REST))
+            SET @REST = ''
+        END
+        ELSE
+        BEGIN
+            SET @ID = LTRIM(RTRIM(SUBSTRING(@REST, 1, @POS - 1)))
+            SET @REST = SUBSTRING(@REST, @POS + 1, LEN(@REST))
+        END
+        SET @NAME = NULL
+        SELECT @NAME = PROPERTYNAME FROM PROPERTIES WHERE PROPERTYID = @ID
+        IF @COUNT = 0
+            SET @RESULT = ISNULL(@NAME, '')
+        ELSE
+            SET @RESULT = @RESULT + ',' + ISNULL(@NAME, '')
+        SET @COUNT = @COUNT + 1
+    END
+    RETURN @RESULT
+END
+GO
+
+-- The data types (TEXT, NUMERIC, DATE, USERGROUP ...) of the comma-separated index ids, paired as above.
+CREATE FUNCTION DBO.WF_GETINDEXTYPELIST (@IDS NVARCHAR(MAX))
+RETURNS NVARCHAR(MAX)
+AS
+BEGIN
+    DECLARE @RESULT NVARCHAR(MAX), @REST NVARCHAR(MAX), @ID NVARCHAR(255), @TYPE VARCHAR(20), @POS INT, @COUNT INT
+    SET @REST = LTRIM(RTRIM(ISNULL(@IDS, '')))
+    IF @REST = '' RETURN '-1'
+    SET @RESULT = ''
+    SET @COUNT = 0
+    WHILE LEN(@REST) > 0
+    BEGIN
+        SET @POS = CHARINDEX(',', @REST)
+        IF @POS = 0
+        BEGIN
+            SET @ID = LTRIM(RTRIM(@REST))
+            SET @REST = ''
+        END
+        ELSE
+        BEGIN
+            SET @ID = LTRIM(RTRIM(SUBSTRING(@REST, 1, @POS - 1)))
+            SET @REST = SUBSTRING(@REST, @POS + 1, LEN(@REST))
+        END
+        SET @TYPE = NULL
+        SELECT @TYPE = DATATYPE FROM PROPERTIES WHERE PROPERTYID = @ID
+        IF @COUNT = 0
+            SET @RESULT = ISNULL(@TYPE, '')
+        ELSE
+            SET @RESULT = @RESULT + ',' + ISNULL(@TYPE, '')
+        SET @COUNT = @COUNT + 1
+    END
+    RETURN @RESULT
+END
+GO
+
+-- The name paths ('Cabinet\Folder\File') of the comma-separated document ids of a relate-to action, joined by
+-- @SEP; 'FALSE' for one that is deleted or gone; '-1' when no id is given.
+CREATE FUNCTION DBO.WF_GETDOCNAMEPATHLIST (@IDS NVARCHAR(MAX), @SEP NVARCHAR(10))
+RETURNS NVARCHAR(MAX)
+AS
+BEGIN
+    DECLARE @RESULT NVARCHAR(MAX), @REST NVARCHAR(MAX), @ID VARCHAR(10), @P NVARCHAR(MAX), @POS INT, @COUNT INT
+    SET @REST = LTRIM(RTRIM(ISNULL(@IDS, '')))
+    IF @REST = '' RETURN '-1'
+    SET @RESULT = ''
+    SET @COUNT = 0
+    WHILE LEN(@REST) > 0
+    BEGIN
+        SET @POS = CHARINDEX(',', @REST)
+        IF @POS = 0
+        BEGIN
+            SET @ID = LTRIM(RTRIM(@REST))
+            SET @REST = ''
+        END
+        ELSE
+        BEGIN
+            SET @ID = LTRIM(RTRIM(SUBSTRING(@REST, 1, @POS - 1)))
+            SET @REST = SUBSTRING(@REST, @POS + 1, LEN(@REST))
+        END
+        SET @P = DBO.ABSOLUTENAMEPATH(@ID, 'N')
+        IF @P IS NULL
+            SET @P = 'FALSE'
+        ELSE
+            SET @P = SUBSTRING(@P, CHARINDEX('>', @P) + 1, LEN(@P))
+        IF @COUNT = 0
+            SET @RESULT = @P
+        ELSE
+            SET @RESULT = @RESULT + @SEP + @P
+        SET @COUNT = @COUNT + 1
+    END
+    RETURN @RESULT
+END
+GO
+
+-- ==== 032 dvWFHistory ====
+
+-- The last part of a path ('Cabinet\Folder\a.pdf' gives 'a.pdf').
+CREATE FUNCTION DBO.GETFILENAME (@PATH NVARCHAR(MAX))
+RETURNS NVARCHAR(MAX)
+AS
+BEGIN
+    IF @PATH IS NULL RETURN NULL
+    RETURN REVERSE(LEFT(REVERSE(@PATH), CHARINDEX('\', REVERSE(@PATH) + '\') - 1))
+END
+GO
+
+-- The ID paths (ABSOLUTENAMEPATH's 'FD..\FD..\FL..' part) of a comma-separated list of file IDs, comma-separated,
+-- so that a folder's ID is found in the list of every run on a document below it.
+CREATE FUNCTION DBO.WF_GETDOCPATHLIST (@DOCIDS NVARCHAR(MAX))
+RETURNS NVARCHAR(MAX)
+AS
+BEGIN
+    DECLARE @RESULT NVARCHAR(MAX), @REST NVARCHAR(MAX), @ID NVARCHAR(255), @P NVARCHAR(MAX), @POS INT
+    SET @RESULT = ''
+    SET @REST = ISNULL(@DOCIDS, '')
+    WHILE LEN(@REST) > 0
+    BEGIN
+        SET @POS = CHARINDEX(',', @REST)
+        IF @POS = 0
+        BEGIN
+            SET @ID = LTRIM(RTRIM(@REST))
+            SET @REST = ''
+        END
+        ELSE
+        BEGIN
+            SET @ID = LTRIM(RTRIM(SUBSTRING(@REST, 1, @POS - 1)))
+            SET @REST = SUBSTRING(@REST, @POS + 1, LEN(@REST))
+        END
+        SET @P = DBO.ABSOLUTENAMEPATH(@ID, 'X')
+        IF @P IS NOT NULL
+        BEGIN
+            IF @RESULT = ''
+                SET @RESULT = LEFT(@P, CHARINDEX('>', @P) - 1)
+            ELSE
+                SET @RESULT = @RESULT + ',' + LEFT(@P, CHARINDEX('>', @P) - 1)
+        END
+    END
+    RETURN @RESULT
+END
+GO
+
+-- ==== 035 EmailLog ====
+
+-- The name paths ('Cabinet\Folder\File') of the comma-separated file IDs, joined by @SEP; IDs of missing or deleted
+-- files are left out; '' when none is found (the control shows the result as is and tests it for empty).
+CREATE FUNCTION DBO.SHARE_GETDOCNAMELIST (@IDS NVARCHAR(MAX), @SEP NVARCHAR(10))
+RETURNS NVARCHAR(MAX)
+AS
+BEGIN
+    DECLARE @RESULT NVARCHAR(MAX), @REST NVARCHAR(MAX), @ID VARCHAR(20), @P NVARCHAR(MAX), @POS INT
+    SET @RESULT = ''
+    SET @REST = ISNULL(@IDS, '')
+    WHILE LEN(@REST) > 0
+    BEGIN
+        SET @POS = CHARINDEX(',', @REST)
+        IF @POS = 0
+        BEGIN
+            SET @ID = LTRIM(RTRIM(@REST))
+            SET @REST = ''
+        END
+        ELSE
+        BEGIN
+            SET @ID = LTRIM(RTRIM(SUBSTRING(@REST, 1, @POS - 1)))
+            SET @REST = SUBSTRING(@REST, @POS + 1, LEN(@REST))
+        END
+        SET @P = DBO.ABSOLUTENAMEPATH(@ID, 'N')
+        IF @P IS NOT NULL
+        BEGIN
+            SET @P = SUBSTRING(@P, CHARINDEX('>', @P) + 1, LEN(@P))
+            SET @RESULT = CASE WHEN @RESULT = '' THEN @P ELSE @RESULT + @SEP + @P END
+        END
+    END
+    RETURN @RESULT
+END
+GO

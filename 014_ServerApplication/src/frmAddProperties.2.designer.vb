@@ -219,7 +219,7 @@ Partial Class frmAddProperties
         Me.DvAttachment1.ShowOnlyInitiator = False
         Me.DvAttachment1.ShowSelectAll = True
         Me.DvAttachment1.ShowWorkflowUser = False
-        Me.DvAttachment1.UserControlMode = dvAttachment.dvAttachment.BrowseMode.SingleUser
+        Me.DvAttachment1.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
         Me.DvAttachment1.UserID = Nothing
         Me.DvAttachment1.WorkflowID = ""
         '

@@ -251,7 +251,7 @@ Partial Class frmNewWFStep
         Me.dvAttachParticipants.ShowLinkButton = True
         Me.dvAttachParticipants.ShowOnlyInitiator = True
         Me.dvAttachParticipants.ShowWorkflowUser = True
-        Me.dvAttachParticipants.UserControlMode = dvAttachment.dvAttachment.BrowseMode.FullMode
+        Me.dvAttachParticipants.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
         Me.dvAttachParticipants.UserID = Nothing
         Me.dvAttachParticipants.WorkflowID = ""
         '
@@ -268,7 +268,7 @@ Partial Class frmNewWFStep
         Me.dvAttachRefDoc.ShowLinkButton = True
         Me.dvAttachRefDoc.ShowOnlyInitiator = False
         Me.dvAttachRefDoc.ShowWorkflowUser = True
-        Me.dvAttachRefDoc.UserControlMode = dvAttachment.dvAttachment.BrowseMode.FileFolderMode
+        Me.dvAttachRefDoc.UserControlMode = dvAttachment.dvAttachment.BrowseMode.FilesAndFolders
         Me.dvAttachRefDoc.UserID = Nothing
         Me.dvAttachRefDoc.WorkflowID = ""
         '
@@ -665,7 +665,7 @@ Partial Class frmNewWFStep
         Me.dvAttachReminderTo.ShowLinkButton = True
         Me.dvAttachReminderTo.ShowOnlyInitiator = False
         Me.dvAttachReminderTo.ShowWorkflowUser = True
-        Me.dvAttachReminderTo.UserControlMode = dvAttachment.dvAttachment.BrowseMode.FullMode
+        Me.dvAttachReminderTo.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
         Me.dvAttachReminderTo.UserID = Nothing
         Me.dvAttachReminderTo.WorkflowID = ""
         '
@@ -752,7 +752,7 @@ Partial Class frmNewWFStep
         Me.dvAttachODTo.ShowLinkButton = True
         Me.dvAttachODTo.ShowOnlyInitiator = False
         Me.dvAttachODTo.ShowWorkflowUser = True
-        Me.dvAttachODTo.UserControlMode = dvAttachment.dvAttachment.BrowseMode.FullMode
+        Me.dvAttachODTo.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
         Me.dvAttachODTo.UserID = Nothing
         Me.dvAttachODTo.WorkflowID = ""
         '

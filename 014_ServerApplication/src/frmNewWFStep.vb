@@ -55,7 +55,7 @@ Public Class frmNewWFStep
         dvAttachRefDoc.ConnectionString = connectionString
         dvAttachRefDoc.UserID = strUserId
         dvAttachRefDoc.AllowDelete = True
-        dvAttachRefDoc.UserControlMode = dvAttachment.dvAttachment.BrowseMode.FileFolderMode
+        dvAttachRefDoc.UserControlMode = dvAttachment.dvAttachment.BrowseMode.FilesAndFolders
         dvAttachRefDoc.ControlUseAt = dvAttachment.dvAttachment.UseAt.MiscDVFunction
 
         'participant
@@ -63,7 +63,7 @@ Public Class frmNewWFStep
         dvAttachParticipants.ConnectionString = connectionString
         dvAttachParticipants.UserID = strUserId
         dvAttachParticipants.AllowDelete = True
-        dvAttachParticipants.UserControlMode = dvAttachment.dvAttachment.BrowseMode.FullMode
+        dvAttachParticipants.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
         ' Of the three recipient lists, only the participant list limits the initiator entry this
         ' way.
         dvAttachParticipants.ShowOnlyInitiator = True
@@ -79,7 +79,7 @@ Public Class frmNewWFStep
         dvAttachODTo.ConnectionString = connectionString
         dvAttachODTo.UserID = strUserId
         dvAttachODTo.AllowDelete = True
-        dvAttachODTo.UserControlMode = dvAttachment.dvAttachment.BrowseMode.FullMode
+        dvAttachODTo.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
         dvAttachODTo.ShowOnlyInitiator = False
         If objWF.FolderTrigger = "" And objWF.ProfileTrigger = "" Then
             dvAttachODTo.IsTriggeredByUser = True
@@ -90,7 +90,7 @@ Public Class frmNewWFStep
         dvAttachReminderTo.ConnectionString = connectionString
         dvAttachReminderTo.UserID = strUserId
         dvAttachReminderTo.AllowDelete = True
-        dvAttachReminderTo.UserControlMode = dvAttachment.dvAttachment.BrowseMode.FullMode
+        dvAttachReminderTo.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
         dvAttachReminderTo.ShowOnlyInitiator = False
         If objWF.FolderTrigger = "" And objWF.ProfileTrigger = "" Then
             dvAttachReminderTo.IsTriggeredByUser = True

@@ -347,7 +347,7 @@ Partial Class frmNewWorkFlow
         Me.dvAttachWatcher.Name = "dvAttachWatcher"
         Me.dvAttachWatcher.ShowLinkButton = True
         Me.dvAttachWatcher.ShowWorkflowUser = True
-        Me.dvAttachWatcher.UserControlMode = dvAttachment.dvAttachment.BrowseMode.AllUser
+        Me.dvAttachWatcher.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
         Me.dvAttachWatcher.UserID = Nothing
         Me.dvAttachWatcher.WorkflowID = ""
         '
@@ -361,7 +361,7 @@ Partial Class frmNewWorkFlow
         Me.dvAttachManager.Name = "dvAttachManager"
         Me.dvAttachManager.ShowLinkButton = True
         Me.dvAttachManager.ShowWorkflowUser = True
-        Me.dvAttachManager.UserControlMode = dvAttachment.dvAttachment.BrowseMode.AllUser
+        Me.dvAttachManager.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
         Me.dvAttachManager.UserID = Nothing
         Me.dvAttachManager.WorkflowID = ""
         '
@@ -376,7 +376,7 @@ Partial Class frmNewWorkFlow
         Me.dvAttachInitiator.Name = "dvAttachInitiator"
         Me.dvAttachInitiator.ShowLinkButton = True
         Me.dvAttachInitiator.ShowWorkflowUser = True
-        Me.dvAttachInitiator.UserControlMode = dvAttachment.dvAttachment.BrowseMode.AllUser
+        Me.dvAttachInitiator.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
         Me.dvAttachInitiator.UserID = Nothing
         Me.dvAttachInitiator.WorkflowID = ""
         '
@@ -484,7 +484,7 @@ Partial Class frmNewWorkFlow
         Me.dvAttachFolders.Name = "dvAttachFolders"
         Me.dvAttachFolders.ShowLinkButton = True
         Me.dvAttachFolders.ShowWorkflowUser = True
-        Me.dvAttachFolders.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Folder
+        Me.dvAttachFolders.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Folders
         Me.dvAttachFolders.UserID = Nothing
         Me.dvAttachFolders.WorkflowID = ""
         '

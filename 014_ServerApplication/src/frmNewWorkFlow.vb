@@ -32,7 +32,7 @@ Public Class frmNewWorkFlow
         dvAttachInitiator.ConnectionString = connectionString
         dvAttachInitiator.UserID = strUserId
         dvAttachInitiator.AllowDelete = True
-        dvAttachInitiator.UserControlMode = dvAttachment.dvAttachment.BrowseMode.AllUser
+        dvAttachInitiator.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
         dvAttachInitiator.ControlUseAt = dvAttachment.dvAttachment.UseAt.WorkflowTransitions
         ' The three participant lists hide workflow users, overriding the designer setting. The
         ' folder list keeps the designer value.
@@ -41,21 +41,21 @@ Public Class frmNewWorkFlow
         dvAttachManager.ConnectionString = connectionString
         dvAttachManager.UserID = strUserId
         dvAttachManager.AllowDelete = True
-        dvAttachManager.UserControlMode = dvAttachment.dvAttachment.BrowseMode.AllUser
+        dvAttachManager.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
         dvAttachManager.ControlUseAt = dvAttachment.dvAttachment.UseAt.WorkflowTransitions
         dvAttachManager.ShowWorkflowUser = False
 
         dvAttachWatcher.ConnectionString = connectionString
         dvAttachWatcher.UserID = strUserId
         dvAttachWatcher.AllowDelete = True
-        dvAttachWatcher.UserControlMode = dvAttachment.dvAttachment.BrowseMode.AllUser
+        dvAttachWatcher.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
         dvAttachWatcher.ControlUseAt = dvAttachment.dvAttachment.UseAt.WorkflowTransitions
         dvAttachWatcher.ShowWorkflowUser = False
 
         dvAttachFolders.ConnectionString = connectionString
         dvAttachFolders.UserID = strUserId
         dvAttachFolders.AllowDelete = True
-        dvAttachFolders.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Folder
+        dvAttachFolders.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Folders
         dvAttachFolders.ControlUseAt = dvAttachment.dvAttachment.UseAt.WorkflowTransitions
     End Sub
 

@@ -175,7 +175,7 @@ Partial Class frmWFStepTransitions
         Me.dvAttachTo.ShowLinkButton = True
         Me.dvAttachTo.ShowOnlyInitiator = False
         Me.dvAttachTo.ShowWorkflowUser = True
-        Me.dvAttachTo.UserControlMode = dvAttachment.dvAttachment.BrowseMode.BrowseUser
+        Me.dvAttachTo.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
         Me.dvAttachTo.UserID = Nothing
         Me.dvAttachTo.WorkflowID = ""
         '

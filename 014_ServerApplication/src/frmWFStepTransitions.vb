@@ -41,7 +41,7 @@ Public Class frmWFStepTransitions
         dvAttachTo.UserID = strUserId
         dvAttachTo.AllowDelete = True
 
-        dvAttachTo.UserControlMode = dvAttachment.dvAttachment.BrowseMode.BrowseUser
+        dvAttachTo.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
 
         'ACL settings
         dvAttachTo.ShowLinkButton = True

@@ -114,7 +114,7 @@ Partial Class dvUserDefaults
         Me.dvAttachUsers.ShowOnlyInitiator = True
         Me.dvAttachUsers.ShowSelectAll = False
         Me.dvAttachUsers.ShowWorkflowUser = True
-        Me.dvAttachUsers.UserControlMode = dvAttachment.dvAttachment.BrowseMode.User
+        Me.dvAttachUsers.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
         Me.dvAttachUsers.UserID = Nothing
         Me.dvAttachUsers.WorkflowID = ""
         '

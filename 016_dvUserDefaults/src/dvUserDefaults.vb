@@ -126,7 +126,7 @@ Public Class dvUserDefaults
             dvAttachUsers.ConnectionString = ConnectionString
             dvAttachUsers.UserID = "UR0000"
             dvAttachUsers.AllowDelete = True
-            dvAttachUsers.UserControlMode = dvAttachment.dvAttachment.BrowseMode.User
+            dvAttachUsers.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
             dvAttachUsers.ShowOnlyInitiator = False
             dvAttachUsers.IsTriggeredByUser = False
             dvAttachUsers.ShowWorkflowUser = False

@@ -20,7 +20,7 @@ Partial Public Class frmNewWFStep
         dvAttachRefDoc.ConnectionString = _ConString
         dvAttachRefDoc.UserID = _UserId
         dvAttachRefDoc.AllowDelete = True
-        dvAttachRefDoc.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Documents
+        dvAttachRefDoc.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Files
         dvAttachRefDoc.ControlUseAt = _controlUseAt
 
         dvAttachParticipants.ConnectionString = _ConString

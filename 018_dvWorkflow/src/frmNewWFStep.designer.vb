@@ -237,7 +237,7 @@ Partial Class frmNewWFStep
         Me.dvAttachParticipants.ShowOnlyInitiator = True
         Me.dvAttachParticipants.ShowSelectAll = False
         Me.dvAttachParticipants.ShowWorkflowUser = True
-        Me.dvAttachParticipants.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Participant
+        Me.dvAttachParticipants.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
         Me.dvAttachParticipants.UserID = Nothing
         Me.dvAttachParticipants.WorkflowID = ""
         '
@@ -260,7 +260,7 @@ Partial Class frmNewWFStep
         Me.dvAttachRefDoc.ShowOnlyInitiator = False
         Me.dvAttachRefDoc.ShowSelectAll = False
         Me.dvAttachRefDoc.ShowWorkflowUser = True
-        Me.dvAttachRefDoc.UserControlMode = dvAttachment.dvAttachment.BrowseMode.All
+        Me.dvAttachRefDoc.UserControlMode = dvAttachment.dvAttachment.BrowseMode.FilesAndFolders
         Me.dvAttachRefDoc.UserID = Nothing
         Me.dvAttachRefDoc.WorkflowID = ""
         '
@@ -708,7 +708,7 @@ Partial Class frmNewWFStep
         Me.dvAttachReminderTo.ShowOnlyInitiator = False
         Me.dvAttachReminderTo.ShowSelectAll = False
         Me.dvAttachReminderTo.ShowWorkflowUser = True
-        Me.dvAttachReminderTo.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Participant
+        Me.dvAttachReminderTo.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
         Me.dvAttachReminderTo.UserID = Nothing
         Me.dvAttachReminderTo.WorkflowID = ""
         '
@@ -801,7 +801,7 @@ Partial Class frmNewWFStep
         Me.dvAttachODTo.ShowOnlyInitiator = False
         Me.dvAttachODTo.ShowSelectAll = False
         Me.dvAttachODTo.ShowWorkflowUser = True
-        Me.dvAttachODTo.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Participant
+        Me.dvAttachODTo.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
         Me.dvAttachODTo.UserID = Nothing
         Me.dvAttachODTo.WorkflowID = ""
         '

@@ -376,7 +376,7 @@ Partial Class frmNewWorkFlow
         Me.dvAttachWatcher.ShowOnlyInitiator = False
         Me.dvAttachWatcher.ShowSelectAll = False
         Me.dvAttachWatcher.ShowWorkflowUser = True
-        Me.dvAttachWatcher.UserControlMode = dvAttachment.dvAttachment.BrowseMode.multiple
+        Me.dvAttachWatcher.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
         Me.dvAttachWatcher.UserID = Nothing
         Me.dvAttachWatcher.WorkflowID = ""
         '
@@ -399,7 +399,7 @@ Partial Class frmNewWorkFlow
         Me.dvAttachManager.ShowOnlyInitiator = False
         Me.dvAttachManager.ShowSelectAll = False
         Me.dvAttachManager.ShowWorkflowUser = True
-        Me.dvAttachManager.UserControlMode = dvAttachment.dvAttachment.BrowseMode.multiple
+        Me.dvAttachManager.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
         Me.dvAttachManager.UserID = Nothing
         Me.dvAttachManager.WorkflowID = ""
         '
@@ -423,7 +423,7 @@ Partial Class frmNewWorkFlow
         Me.dvAttachInitiator.ShowOnlyInitiator = False
         Me.dvAttachInitiator.ShowSelectAll = False
         Me.dvAttachInitiator.ShowWorkflowUser = True
-        Me.dvAttachInitiator.UserControlMode = dvAttachment.dvAttachment.BrowseMode.multiple
+        Me.dvAttachInitiator.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
         Me.dvAttachInitiator.UserID = Nothing
         Me.dvAttachInitiator.WorkflowID = ""
         '
@@ -544,7 +544,7 @@ Partial Class frmNewWorkFlow
         Me.dvAttachFolders.ShowOnlyInitiator = False
         Me.dvAttachFolders.ShowSelectAll = False
         Me.dvAttachFolders.ShowWorkflowUser = True
-        Me.dvAttachFolders.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Folder
+        Me.dvAttachFolders.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Folders
         Me.dvAttachFolders.UserID = Nothing
         Me.dvAttachFolders.WorkflowID = ""
         '

@@ -223,7 +223,7 @@ Partial Class frmWFStepTransitions
         Me.dvAttachTo.ShowOnlyInitiator = False
         Me.dvAttachTo.ShowSelectAll = False
         Me.dvAttachTo.ShowWorkflowUser = True
-        Me.dvAttachTo.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Stepuser
+        Me.dvAttachTo.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
         Me.dvAttachTo.UserID = Nothing
         Me.dvAttachTo.WorkflowID = ""
         '

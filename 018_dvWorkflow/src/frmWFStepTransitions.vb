@@ -32,7 +32,7 @@ Public Class frmWFStepTransitions
         dvAttachTo.ConnectionString = _ConString
         dvAttachTo.UserID = _UserId
         dvAttachTo.AllowDelete = True
-        dvAttachTo.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Stepuser
+        dvAttachTo.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
         dvAttachTo.ShowLinkButton = True
         dvAttachTo.ShowOnlyInitiator = False
         ' Attachment users count as user-triggered only when the workflow has neither a folder

@@ -46,7 +46,7 @@ Public Class dvListExportas
             _ExportFileName = value
         End Set
     End Property
-    Private Sub dvListExport_Resize(sender As Object, e As EventArgs)
+    Private Sub dvListExport_Resize(sender As Object, e As EventArgs) Handles Me.Resize
         Me.Height = 23
         Me.Width = 39
     End Sub
@@ -253,7 +253,7 @@ Public Class dvListExportas
             Next
 
         Catch Ex As Exception
-            Call ModMain.WriteLogError(ModMain.LogLocation.none, Ex)
+            Call ModMain.WriteLogError(ModMain.LogLocation.Client, Ex)
         Finally
             ' EndUpdate sits in Finally so the view always resumes painting, even if an expansion
             ' throws.

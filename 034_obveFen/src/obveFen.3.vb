@@ -34,7 +34,7 @@ Partial Public Class obveFen
             dvUsers.ConnectionString = ConnectionString
             dvUsers.UserID = strUserID
             dvUsers.AllowDelete = True
-            dvUsers.UserControlMode = dvAttachment.dvAttachment.BrowseMode.SingleMode
+            dvUsers.UserControlMode = dvAttachment.dvAttachment.BrowseMode.Users
             dvUsers.ShowLinkButton = True
 
             ' Adds one empty entry per image in imglstMain, so IconArrayMain has the same length

@@ -184,7 +184,7 @@ namespace SqlServerStandIn
         public Routine Routine(string name) { lock (cat.R) return cat.R.TryGetValue(name, out var r) ? r : null; }
 
         // ---- transactions ----
-        public void BeginTran() { if (TranCount++ == 0) Exec("BEGIN IMMEDIATE"); }
+        public void BeginTran() { if (TranCount++ == 0) Exec("BEGIN"); }
         public void Commit()
         {
             if (TranCount == 0) throw new SqlError(3902, "The COMMIT TRANSACTION request has no corresponding BEGIN TRANSACTION.");

@@ -150,7 +150,7 @@ namespace SqlServerStandIn
                         if (kind == "UPDATE" && !setSeen) { setSeen = true; continue; }
                         if (kind == "ALTER" || prevW("DELETE", "UPDATE")) continue;
                         return j;
-                    case "DELETE": case "UPDATE": if (prevW("ON", "FOR", "AFTER", "OF") || prev.IsOp(",")) continue; return j;
+                    case "DELETE": case "UPDATE": if (kind != "SET" && (prevW("ON", "FOR", "AFTER", "OF") || prev.IsOp(","))) continue; return j;
                     case "EXEC": case "EXECUTE": if (kind == "INSERT" && !values && !setSeen) { setSeen = true; continue; } return j;
                     case "IF": if (prevW("TABLE", "PROCEDURE", "PROC", "VIEW", "FUNCTION", "INDEX", "DATABASE")) continue; return j;
                     case "DROP": if (kind == "ALTER") continue; return j;

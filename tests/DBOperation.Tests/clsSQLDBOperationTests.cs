@@ -80,6 +80,24 @@ namespace DBOperation.Tests
         }
 
         [Fact]
+        public void StatementAfterSetNocountRuns()
+        {
+            using (var db = Db())
+            {
+                db.cmdExecuteNonQuery("INSERT INTO ITEMS (NAME) VALUES (@n)", new ArrayList { "n" }, new ArrayList { "gone" });
+                db.cmdExecuteNonQuery("SET NOCOUNT ON\nDELETE FROM ITEMS WHERE NAME = @n", new ArrayList { "n" }, new ArrayList { "gone" });
+                Assert.Equal(0, db.cmdExecuteScalar("SELECT COUNT(*) FROM ITEMS WHERE NAME = 'gone'"));
+            }
+        }
+
+        [Fact]
+        public void CaseElseInSetAndInSelectUnderIfElse()
+        {
+            using (var db = Db())
+                Assert.Equal("two", db.cmdExecuteScalar("DECLARE @x INT\nSET @x = CASE WHEN 1 = 2 THEN 1 ELSE 2 END\nIF @x = 1\n SELECT 'one'\nELSE\n SELECT CASE WHEN @x = 2 THEN 'two' ELSE 'other' END"));
+        }
+
+        [Fact]
         public void BadSqlReachesTheCallerAsSqlException()
         {
             using (var db = Db())

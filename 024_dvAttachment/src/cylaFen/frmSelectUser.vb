@@ -101,7 +101,7 @@ Public Class frmSelectUser
 
     Private Sub frmSelectUser_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Try
-            Me.Icon = mainModule.newImage
+            Me.Icon = dvAttachment.mainModule.newImage
         Catch ex As Exception
             WriteLogError(LogLocation.Client, ex)
         End Try

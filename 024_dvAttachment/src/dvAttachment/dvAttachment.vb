@@ -384,9 +384,9 @@ Public Class dvAttachment
 
         Catch ex As Exception
             If Me.ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.FrontWebModuleTypeDVAttachmentDLL, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.BackModuleLogTypeServer_UserLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -399,9 +399,9 @@ Public Class dvAttachment
             End If
         Catch ex As Exception
             If Me.ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.FrontWebModuleTypeDVAttachmentDLL, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.BackModuleLogTypeServer_UserLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -452,9 +452,9 @@ Public Class dvAttachment
             objItemInfo = Nothing
         Catch ex As Exception
             If Me.ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.FrontWebModuleTypeDVAttachmentDLL, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.BackModuleLogTypeServer_UserLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -482,7 +482,7 @@ Public Class dvAttachment
                     Return ""
             End Select
         Catch ex As Exception
-            WriteLogError(LogLocation.BackModuleLogTypeServer_UserLog, ex)
+            WriteLogError(LogLocation.Server, ex)
         End Try
     End Function
 
@@ -524,9 +524,9 @@ Public Class dvAttachment
             Next
         Catch ex As Exception
             If Me.ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.FrontWebModuleTypeDVAttachmentDLL, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.BackModuleLogTypeServer_UserLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -564,9 +564,9 @@ Public Class dvAttachment
             objItemInfo = Nothing
         Catch ex As Exception
             If Me.ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.FrontWebModuleTypeDVAttachmentDLL, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.BackModuleLogTypeServer_UserLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -635,9 +635,9 @@ Public Class dvAttachment
             objItemInfo = Nothing
         Catch ex As Exception
             If Me.ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.FrontWebModuleTypeDVAttachmentDLL, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.BackModuleLogTypeServer_UserLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -679,9 +679,9 @@ Public Class dvAttachment
             End If
         Catch ex As Exception
             If Me.ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.FrontWebModuleTypeDVAttachmentDLL, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.BackModuleLogTypeServer_UserLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -707,9 +707,9 @@ Public Class dvAttachment
             objItemInfo = Nothing
         Catch ex As Exception
             If Me.ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.FrontWebModuleTypeDVAttachmentDLL, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.BackModuleLogTypeServer_UserLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -725,9 +725,9 @@ Public Class dvAttachment
             Next
         Catch ex As Exception
             If Me.ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.FrontWebModuleTypeDVAttachmentDLL, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.BackModuleLogTypeServer_UserLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Function
@@ -802,9 +802,9 @@ Public Class dvAttachment
             IconArrayMain.Add("DVINDEX")
         Catch ex As Exception
             If Me.ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.FrontWebModuleTypeDVAttachmentDLL, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.BackModuleLogTypeServer_UserLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -826,9 +826,9 @@ Public Class dvAttachment
             End If
         Catch ex As Exception
             If Me.ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.FrontWebModuleTypeDVAttachmentDLL, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.BackModuleLogTypeServer_UserLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -1014,9 +1014,9 @@ Public Class dvAttachment
             Return False
         Catch ex As Exception
             If Me.ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.FrontWebModuleTypeDVAttachmentDLL, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.BackModuleLogTypeServer_UserLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
             Return False
         End Try
@@ -1046,9 +1046,9 @@ Public Class dvAttachment
             End If
         Catch ex As Exception
             If Me.ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.FrontWebModuleTypeDVAttachmentDLL, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.BackModuleLogTypeServer_UserLog, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
             Return True
         End Try
@@ -1097,7 +1097,7 @@ Public Class dvAttachment
                                 Dim flgfound As Boolean = False
                                 ' Read right alone is enough. Otherwise preview right is accepted
                                 ' when the viewer can open the file's extension.
-                                If (FileFolderRight(strFileID, GalbeRio.ModMain.RIGHT.READ, Me.UserID)) OrElse (CanOpenbyGDPictureViewer(System.IO.Path.GetExtension(objOpenVault.arrNamePath.Item(i))) = True AndAlso FileFolderRight(strFileID, GalbeRio.ModMain.RIGHT.PREVIEW, Me.UserID)) Then
+                                If (FileFolderRight(strFileID, mainModule.RIGHT.READ, Me.UserID)) OrElse (CanOpenbyGDPictureViewer(System.IO.Path.GetExtension(objOpenVault.arrNamePath.Item(i))) = True AndAlso FileFolderRight(strFileID, mainModule.RIGHT.PREVIEW, Me.UserID)) Then
                                     For j As Short = 0 To Me.layoutIcon.RowCount - 1
                                         ' Duplicates are found by ATTACHMENTID across every card.
                                         If Me.layoutIcon.GetRowCellValue(j, "ATTACHMENTID").ToString = System.IO.Path.GetFileName(objOpenVault.arrIDPath.Item(i)) Then
@@ -1252,7 +1252,7 @@ Public Class dvAttachment
                     Next
                 End If
                 dt.AcceptChanges()
-                Dim dlg = New frmSelectUser(dt, IsTriggeredByUser)
+                Dim dlg = New cylaFen.frmSelectUser(dt, IsTriggeredByUser)
                 dlg.setFindPanel = True
                 dlg.ShowSelectAll = ShowSelectAll
                 If dlg.ShowDialog(Me) = DialogResult.OK Then
