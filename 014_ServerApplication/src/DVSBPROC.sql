@@ -260,14 +260,15 @@ GO
 
 -- ==== 001 JalraVex: favourites (MYWORKSPACEDOCS rows with EVENTCODE 1) ====
 
--- INTID: 0 all, 1 files, 2 folders.
+-- INTID: 0 all, 1 files, 2 folders, 3 files and folders (no saved searches).
 CREATE PROCEDURE GETFAVORITES @INTID SMALLINT, @USERID CHAR(6)
 AS
 BEGIN
     SET NOCOUNT ON;
     SELECT FFID, FFNAME, ORDERNO, EVENTDATE FROM MYWORKSPACEDOCS
     WHERE USERID = @USERID AND EVENTCODE = 1
-        AND (@INTID = 0 OR (@INTID = 1 AND SUBSTRING(FFID, 1, 2) = 'FL') OR (@INTID = 2 AND SUBSTRING(FFID, 1, 2) = 'FD'))
+        AND (@INTID = 0 OR (@INTID = 1 AND SUBSTRING(FFID, 1, 2) = 'FL') OR (@INTID = 2 AND SUBSTRING(FFID, 1, 2) = 'FD')
+            OR (@INTID = 3 AND SUBSTRING(FFID, 1, 2) IN ('FL', 'FD')))
     ORDER BY ORDERNO
 END
 GO
