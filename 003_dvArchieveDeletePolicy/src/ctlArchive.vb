@@ -18,9 +18,9 @@ Public Class ctlArchive
         Set(ByVal Value As UseAt)
             _controlUseAt = Value
             If _controlUseAt = UseAt.Client Then
-                newImage = New Drawing.Icon(Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(GetType(dvArchieveDeletePolicy.mainModule), "AppIconClient.ico"))
+                newImage = New System.Drawing.Icon(Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(GetType(dvArchieveDeletePolicy.mainModule), "AppIconClient.ico"))
             ElseIf _controlUseAt = UseAt.Server Then
-                newImage = New Drawing.Icon(Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(GetType(dvArchieveDeletePolicy.mainModule), "AppIcon.ico"))
+                newImage = New System.Drawing.Icon(Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(GetType(dvArchieveDeletePolicy.mainModule), "AppIcon.ico"))
             End If
         End Set
     End Property
@@ -63,12 +63,12 @@ Public Class ctlArchive
             End With
             Return dtprofile
         Catch excp As Exception
-            ' Client logs to the event log and Server to the file log. Any other UseAt value logs
+            ' Client logs to the client log and Server to the server log. Any other UseAt value logs
             ' nothing.
             If ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.EventLog, excp)
+                WriteLogError(LogLocation.Client, excp)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.FileLog, excp)
+                WriteLogError(LogLocation.Server, excp)
             End If
 
         End Try
@@ -80,7 +80,7 @@ Public Class ctlArchive
             Dim dtPDs, dtArchive As DataTable
             Dim drArchive As DataRow
             Dim i, iCount As Short
-            dsArchive = oArchiveDelete.GetArchiveData(DataFillFormat.Dataset)
+            dsArchive = oArchiveDelete.GetArchiveData(DataFillFormat.GridFormat)
             dtPDs = dsArchive.Tables(0)
 
             'Create table    
@@ -98,7 +98,7 @@ Public Class ctlArchive
                 ' Profile-based policies carry one profile name in the row. Any other BASEDON
                 ' value reads APPLIEDTO as a comma-separated list of profile ids and looks each
                 ' one up in Tables(1).
-                If dtPDs.Rows(i).Item("BASEDON") = PolicyProfileBasedOn.Profile Then
+                If dtPDs.Rows(i).Item("BASEDON") = BasedOn.ProfileIndexDate Then
                     drArchive.Item("PROFILES") = dtPDs.Rows(i).Item("PROFILENAME")
                 Else
                     Dim PDProfile() As DataRow
@@ -162,9 +162,9 @@ Public Class ctlArchive
             oArchiveDelete = Nothing
         Catch excp As Exception
             If ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.EventLog, excp)
+                WriteLogError(LogLocation.Client, excp)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.FileLog, excp)
+                WriteLogError(LogLocation.Server, excp)
             End If
         End Try
 
@@ -182,9 +182,9 @@ Public Class ctlArchive
             objfrmArchiveDeleteEntry = Nothing
         Catch excp As Exception
             If ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.EventLog, excp)
+                WriteLogError(LogLocation.Client, excp)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.FileLog, excp)
+                WriteLogError(LogLocation.Server, excp)
             End If
         Finally
             OptimizeMemory()
@@ -204,9 +204,9 @@ Public Class ctlArchive
             End If
         Catch excp As Exception
             If ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.EventLog, excp)
+                WriteLogError(LogLocation.Client, excp)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.FileLog, excp)
+                WriteLogError(LogLocation.Server, excp)
             End If
         End Try
     End Sub
@@ -225,9 +225,9 @@ Public Class ctlArchive
             End If
         Catch excp As Exception
             If ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.EventLog, excp)
+                WriteLogError(LogLocation.Client, excp)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.FileLog, excp)
+                WriteLogError(LogLocation.Server, excp)
             End If
         Finally
             OptimizeMemory()
@@ -251,9 +251,9 @@ Public Class ctlArchive
             End If
         Catch excp As Exception
             If ControlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.EventLog, excp)
+                WriteLogError(LogLocation.Client, excp)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.FileLog, excp)
+                WriteLogError(LogLocation.Server, excp)
             End If
         End Try
     End Sub

@@ -145,7 +145,7 @@ Public Class frmEntry
             txtPolicyName.Focus()
         Catch ex As Exception
             If _controlUseAt = UseAt.Desktop Then
-                WriteLogError(LogLocation.Desktop, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -183,7 +183,7 @@ Public Class frmEntry
             objProfile.Dispose()
         Catch ex As Exception
             If _controlUseAt = UseAt.Desktop Then
-                WriteLogError(LogLocation.Desktop, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -318,9 +318,9 @@ Public Class frmEntry
                 objArc.LOCATION = CStr(txtDocsLocation.Tag)
                 Select Case mOpMode
                     Case OpenMode.NewEntry
-                        blnSaved = objArc.SaveArchive(JalraVex.SaveMode.NewMode, objArc)
+                        blnSaved = objArc.SaveArchive(JalraVex.SaveMode.Insert, objArc)
                     Case OpenMode.EditEntry
-                        blnSaved = objArc.SaveArchive(JalraVex.SaveMode.EditMode, objArc)
+                        blnSaved = objArc.SaveArchive(JalraVex.SaveMode.Update, objArc)
                 End Select
 
                 ' Only a successful save closes the dialog with OK. Otherwise it stays open with
@@ -331,7 +331,7 @@ Public Class frmEntry
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Desktop Then
-                WriteLogError(LogLocation.Desktop, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -379,7 +379,7 @@ Public Class frmEntry
 
         Catch ex As Exception
             If _controlUseAt = UseAt.Desktop Then
-                WriteLogError(LogLocation.Desktop, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -422,7 +422,7 @@ Public Class frmEntry
 
         Catch ex As Exception
             If _controlUseAt = UseAt.Desktop Then
-                WriteLogError(LogLocation.Desktop, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -464,7 +464,7 @@ Public Class frmEntry
             chkCmbProfile.SetEditValue("")
         Catch ex As Exception
             If _controlUseAt = UseAt.Desktop Then
-                WriteLogError(LogLocation.Desktop, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -521,7 +521,7 @@ Public Class frmEntry
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Desktop Then
-                WriteLogError(LogLocation.Desktop, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -569,7 +569,7 @@ Public Class frmEntry
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Desktop Then
-                WriteLogError(LogLocation.Desktop, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -626,7 +626,7 @@ Public Class frmEntry
             FillAdditionalIndex(arrProfileID)
         Catch ex As Exception
             If _controlUseAt = UseAt.Desktop Then
-                WriteLogError(LogLocation.Desktop, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -667,7 +667,7 @@ Public Class frmEntry
 
         Catch ex As Exception
             If _controlUseAt = UseAt.Desktop Then
-                WriteLogError(LogLocation.Desktop, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -694,7 +694,7 @@ Public Class frmEntry
 
         Catch ex As Exception
             If _controlUseAt = UseAt.Desktop Then
-                WriteLogError(LogLocation.Desktop, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If

@@ -21,6 +21,9 @@ Public Module mainModule
     Public Enum UseAt
         Client
         Server
+        ' The names frmEntry and the Server Manager use for Client and Server.
+        Desktop = Client
+        dvServerModule = Server
     End Enum
     Sub OpenConnection(ByVal ConnectionString As String)
         Try

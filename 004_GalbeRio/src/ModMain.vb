@@ -158,7 +158,7 @@ Public Module ModMain
     Public Const PipeName = "MELRANEX_PIPE"
     Public Const strProfile_Sep As String = "♠"
     Public Const strEmailRule_Sep As String = "♣"
-    Public Sub WriteLogError(ByVal lgLoc As LogLocation, ByVal ex As Exception)
+    Public Sub WriteLogError(Optional ByVal lgLoc As LogLocation = LogLocation.Client, Optional ByVal ex As Exception = Nothing)
         Select Case lgLoc
             Case ModMain.LogLocation.Client
                 WriteLog(ex.ToString)

@@ -1,5 +1,5 @@
 Imports GalbeRio
-Imports dvListExportAs.dvListExportAs.ExportFormat
+Imports dvListExportAs.dvListExportas.ExportType
 Imports System.Security.Cryptography
 Imports System.Data.SqlClient
 Imports DevExpress.XtraGrid.Columns

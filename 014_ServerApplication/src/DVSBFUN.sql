@@ -429,3 +429,56 @@ BEGIN
     RETURN @RESULT
 END
 GO
+
+-- ==== 016 dvUserDefaults (through 024 dvAttachment.GetUserIDs; also 023) ====
+
+-- The user IDs of a comma-separated list of user and group IDs, comma-separated, each once (in ID
+-- order): a group gives its members (USERGROUP); user IDs (UR, external EU) stand for themselves;
+-- other IDs are left out. Every caller passes NULL for the other two arguments.
+CREATE FUNCTION DBO.WF_GETUSERIDS (@IDS NVARCHAR(MAX), @INSTANCEID INT, @WFID INT)
+RETURNS NVARCHAR(MAX)
+AS
+BEGIN
+    DECLARE @T TABLE (ID CHAR(6))
+    DECLARE @RESULT NVARCHAR(MAX), @REST NVARCHAR(MAX), @ID NVARCHAR(255), @POS INT
+    SET @RESULT = ''
+    SET @REST = ISNULL(@IDS, '')
+    WHILE LEN(@REST) > 0
+    BEGIN
+        SET @POS = CHARINDEX(',', @REST)
+        IF @POS = 0
+        BEGIN
+            SET @ID = LTRIM(RTRIM(@REST))
+            SET @REST = ''
+        END
+        ELSE
+        BEGIN
+            SET @ID = LTRIM(RTRIM(SUBSTRING(@REST, 1, @POS - 1)))
+            SET @REST = SUBSTRING(@REST, @POS + 1, LEN(@REST))
+        END
+        IF @ID LIKE 'GR%'
+            INSERT INTO @T (ID) SELECT USERID FROM USERGROUP WHERE GROUPID = @ID AND USERID NOT IN (SELECT ID FROM @T)
+        IF (@ID LIKE 'UR%' OR @ID LIKE 'EU%') AND NOT EXISTS (SELECT 1 FROM @T WHERE ID = @ID)
+            INSERT INTO @T (ID) VALUES (@ID)
+    END
+    WHILE EXISTS (SELECT 1 FROM @T)
+    BEGIN
+        SELECT @ID = MIN(ID) FROM @T
+        IF @RESULT = ''
+            SET @RESULT = RTRIM(@ID)
+        ELSE
+            SET @RESULT = @RESULT + ',' + RTRIM(@ID)
+        DELETE FROM @T WHERE ID = @ID
+    END
+    RETURN @RESULT
+END
+GO
+
+-- ==== 030 dvDocID (also 023 dvDocIDEdit) ====
+
+-- S: the current position of a cabinet's counter, or of the global counter for 'FD99999999'; no row when none.
+CREATE FUNCTION DOCID_GETCURRENTPOSITION (@FID VARCHAR(10))
+RETURNS TABLE
+AS
+RETURN (SELECT CURRENTPOSITION AS S FROM DOCIDSETTINGS WHERE CABINETID = @FID AND CURRENTPOSITION IS NOT NULL)
+GO

@@ -37,7 +37,7 @@ Partial Module MainModule
     Const ERROR_NO_NETWORK As Long = 1222
     Const ERROR_NOT_CONNECTED As Long = 2250
     Private Declare Function WNetGetConnection Lib "mpr.dll" Alias "WNetGetConnectionA" (ByVal lpszLocalName As String, ByVal lpszRemoteName As System.Text.StringBuilder, ByRef cbRemoteName As Integer) As Integer
-    Public Cl_En As CultureInfo
+    Public Cl_En As CultureInfo = GalbeRio.ModMain.Cl_En
     Private oGdPictureImaging As GdPicture10.GdPictureImaging
     Private oGDPViewver As GdPicture10.GdViewer
     Private InputPDF As GdPicture10.GdPicturePDF

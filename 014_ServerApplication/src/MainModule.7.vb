@@ -303,7 +303,7 @@ Partial Module MainModule
             For j = 0 To 3
                 Try
                     Dim winDirSpecial = Environment.GetFolderPath(Environment.SpecialFolder.System)
-                    Dim windowsDrive = winDirSpecial.Substring(0, 2)
+                    Dim windowsDrive = Left(winDirSpecial, 2)
                     Dim diskClass = New ManagementObject("win32_logicaldisk.deviceid='" & windowsDrive & "'")
                     diskClass.Get()
                     cpuInfo = diskClass("VolumeSerialNumber").ToString()

@@ -100,6 +100,8 @@ Partial Module MainModule
         Application.EnableVisualStyles()
         Application.SetCompatibleTextRenderingDefault(False)
         RegistryEnry()
+        ' The server's skin, as 055 reads it too (empty on a first run).
+        strskinname = CStr(My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\Melranex\DVSB\Server", "Skin", "")) & ""
         SetThreadSkin()
         If Not CheckMelranexRegitryEntries() Then
             Dim setup As New frmSetup
@@ -112,6 +114,8 @@ Partial Module MainModule
         CpuId = GetCpuid()
         ' The database comes first: IsRegister writes the add-on flags through objDB.
         If Not checkSQL_FileServer() Then Exit Sub
+        ' frmServer's constructor already reads user settings through JalraVex.
+        JalraVex.mainmodule.ConnectionString = connectionString
         ' Without a valid licence, and on each start of a trial, the activation screen comes up:
         ' OK (activated, or trial extended) checks again, Ignore (Continue trial) goes on in trial.
         If Not IsRegister() OrElse blnTrail Then

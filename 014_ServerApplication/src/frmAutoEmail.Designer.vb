@@ -291,7 +291,7 @@ Partial Class frmAutoEmail
         Me.ObveFen1.ConnectionString = ""
         Me.ObveFen1.ControlUseAt = obveFen.MainModule.UseAt.Server
         resources.ApplyResources(Me.ObveFen1, "ObveFen1")
-        Me.ObveFen1.Mode = obveFen.EmailFileOpenMode.NONE
+        Me.ObveFen1.Mode = obveFen.EmailFileOpenMode.ADD
         Me.ObveFen1.Name = "ObveFen1"
         TaskSchedulerWindow1.blnCreateSchedule = False
         TaskSchedulerWindow1.EmailResendTime = Nothing

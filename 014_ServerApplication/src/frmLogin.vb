@@ -90,8 +90,9 @@ Public Class frmLogin
             NFR = CBool(objDB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='NFR'", False))
             strConnectMode = 1
             DefaultCursorSB()
-            Me.DialogResult = System.Windows.Forms.DialogResult.OK
+            ' Set first: under Mono the DialogResult setter already raises FormClosing.
             callfromlinkandconnect = True
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
             Me.Close()
         Catch ex As Exception
             WriteLogServer(ex.ToString)

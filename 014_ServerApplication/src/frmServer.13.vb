@@ -602,4 +602,251 @@ Partial Public Class frmServer
 
 #End Region
 
+#Region "Tab lists"
+    ''' <summary>
+    ''' Binds a list to a grid and shows only the named columns, in that order, with their captions.
+    ''' </summary>
+    Private Sub ShowList(ByVal gd As DevExpress.XtraGrid.GridControl, ByVal gv As DevExpress.XtraGrid.Views.Grid.GridView, ByVal dt As DataTable, ByVal cols As String(), ByVal caps As String())
+        gd.DataSource = dt
+        gv.PopulateColumns()
+        gv.OptionsBehavior.Editable = False
+        gv.OptionsView.ShowGroupPanel = False
+        For Each gc As GridColumn In gv.Columns
+            gc.Visible = False
+        Next
+        For i As Integer = 0 To cols.Length - 1
+            gv.Columns(cols(i)).Caption = caps(i)
+            gv.Columns(cols(i)).VisibleIndex = i
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Active users (DELFLAG '1') with the names of their groups in GROUPS; USERTYPE 0 are named
+    ''' users, 1 concurrent ones, AUTHENTICATION 1 those who sign in through Active Directory.
+    ''' </summary>
+    Private Function UserTable() As DataTable
+        Dim dt As DataTable = objDB.cmdDataTable("SELECT USERID,USERNAME,FULLNAME,EMAIL,AUTHENTICATION,ACTIVE,READONLYUSER,USERTYPE,CAST('' AS NVARCHAR(4000)) GROUPS FROM USERMASTER WHERE DELFLAG='1' ORDER BY USERNAME")
+        Dim dtGroups As DataTable = objDB.cmdDataTable("SELECT UG.USERID,G.GROUPNAME FROM USERGROUP UG,GROUPMASTER G WHERE UG.GROUPID=G.GROUPID ORDER BY G.GROUPNAME")
+        For Each dr As DataRow In dt.Rows
+            dr("GROUPS") = String.Join(", ", dtGroups.Select("USERID='" & dr("USERID").ToString.Replace("'", "''") & "'").Select(Function(g) g("GROUPNAME").ToString))
+        Next
+        Return dt
+    End Function
+
+    Private Sub ShowUsers(ByVal gd As DevExpress.XtraGrid.GridControl, ByVal gv As DevExpress.XtraGrid.Views.Grid.GridView, ByVal dt As DataTable, ByVal filter As String, ByVal lblCount As DevExpress.XtraEditors.LabelControl)
+        Dim dtShow As DataTable = New DataView(dt, filter, "USERNAME", DataViewRowState.CurrentRows).ToTable
+        ShowList(gd, gv, dtShow, {"USERNAME", "FULLNAME", "EMAIL", "GROUPS", "AUTHENTICATION", "ACTIVE", "READONLYUSER"},
+                 {My.Resources.frmServer_gvUsers_Col_USERNAME_Cap, My.Resources.frmServer_gvUsers_Col_FULLNAME_Cap, My.Resources.frmServer_gvUsers_Col_EMAIL_Cap, My.Resources.frmServer_gvUsers_Col_GROUPS_Cap,
+                  My.Resources.frmServer_gvUsers_Col_AUTHENTICATION_Cap, My.Resources.frmServer_gvUsers_Col_ACTIVE_Cap, My.Resources.frmServer_gvUsers_Col_READONLY_Cap})
+        lblCount.Text = dtShow.Rows.Count
+    End Sub
+
+    ''' <summary>Users page (all named users) and AD Users page of Users/Groups.</summary>
+    Private Sub FillUsers()
+        Try
+            Dim dt As DataTable = UserTable()
+            ShowUsers(gdUsers, gvUsers, dt, "USERTYPE=0", lblNormalUserCntAns)
+            ShowUsers(gdADUsers, gvADUsers, dt, "USERTYPE=0 AND AUTHENTICATION=1", lblNormalADUserCntAns)
+            cmdEditUser.Enabled = gvUsers.RowCount > 0
+            cmdDeleteUser.Enabled = gvUsers.RowCount > 0
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>Concurrent users and those of them signing in through Active Directory.</summary>
+    Private Sub FillConcurrentUsers()
+        Try
+            Dim dt As DataTable = UserTable()
+            ShowUsers(gdConcUser, gvConcUser, dt, "USERTYPE=1", lblConcUserCntAns)
+            ShowUsers(gdConcADUser, gvConcADUser, dt, "USERTYPE=1 AND AUTHENTICATION=1", lblConcADUserCntAns)
+            btnConcEdit.Enabled = gvConcUser.RowCount > 0
+            btnConcDelete.Enabled = gvConcUser.RowCount > 0
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub FillGroups()
+        Try
+            ShowList(gdGroup, gvGroup, objDB.cmdDataTable("SELECT GROUPID,GROUPNAME,GROUPDESC FROM GROUPMASTER ORDER BY GROUPNAME"),
+                     {"GROUPNAME", "GROUPDESC"}, {My.Resources.Cap_Name, My.Resources.Cap_Desc})
+            cmdEditGroup.Enabled = gvGroup.RowCount > 0
+            cmdDeleteGroup.Enabled = gvGroup.RowCount > 0
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub FillExternalUsers()
+        Try
+            ShowList(gdExtUser, gvExtUser, objDB.cmdDataTable("SELECT USERID,USERNAME,FULLNAME,EMAIL,ACTIVE FROM EXTERNALUSER WHERE DELFLAG='1' ORDER BY USERNAME"),
+                     {"USERNAME", "FULLNAME", "EMAIL", "ACTIVE"},
+                     {My.Resources.frmServer_gvUsers_Col_USERNAME_Cap, My.Resources.frmServer_gvUsers_Col_FULLNAME_Cap, My.Resources.frmServer_gvUsers_Col_EMAIL_Cap, My.Resources.frmServer_gvUsers_Col_ACTIVE_Cap})
+            lblExtUserCntAns.Text = gvExtUser.RowCount
+            btnExditExtUser.Enabled = gvExtUser.RowCount > 0
+            btnDelExtUser.Enabled = gvExtUser.RowCount > 0
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The watch folders (advanced = False) or the advanced imports (True): WATCHFOLDER rows set up
+    ''' on this server (LOCAL_GLOBALWATCHFOLDER 1), told apart by ADVANCEDIMPORT.
+    ''' </summary>
+    Private Sub FillWatchFolders(ByVal advanced As Boolean)
+        Try
+            Dim dt As DataTable = New DataView(objDB.cmdDataTable("SELECT WFID,FOLDERNAME,FOLDERPATH,CHECKMINUTES,ISNULL(ADVANCEDIMPORT,0) ADVANCEDIMPORT FROM WATCHFOLDER WHERE LOCAL_GLOBALWATCHFOLDER=1 ORDER BY FOLDERNAME"),
+                                               "ADVANCEDIMPORT=" & advanced, "", DataViewRowState.CurrentRows).ToTable
+            Dim cols As String() = {"FOLDERNAME", "FOLDERPATH", "CHECKMINUTES"}
+            Dim caps As String() = {My.Resources.Cap_Name, My.Resources.Cap_Location, My.Resources.Cap_Chkmins}
+            If advanced Then
+                ShowList(gdAdvancedImport, gvAdvancedImport, dt, cols, caps)
+                btnEditAdvImp.Enabled = dt.Rows.Count > 0
+                btnDelAdvImp.Enabled = dt.Rows.Count > 0
+            Else
+                ShowList(gdSWF, gvSWF, dt, cols, caps)
+                cmdEditWatchFolder.Enabled = dt.Rows.Count > 0
+                cmdDelWatchFolder.Enabled = dt.Rows.Count > 0
+            End If
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub FillEmailCapture()
+        Try
+            ShowList(gdEmailCapture, gvEmailCapture, objDB.cmdDataTable("SELECT EMAILCAPTUREID,CAPTURENAME,DESCRIPTION,PROTOCOLTYPE,ISENABLE FROM EMAILCAPTURE ORDER BY CAPTURENAME"),
+                     {"CAPTURENAME", "DESCRIPTION", "PROTOCOLTYPE", "ISENABLE"},
+                     {My.Resources.frmServer_gvemailCapture_Name, My.Resources.frmServer_gvemailCapture_Description, My.Resources.frmServer_gvemailCapture_Type, My.Resources.frmServer_gvEmailCapture_Enabled})
+            btnEmailEdit.Enabled = gvEmailCapture.RowCount > 0
+            btnEmailDelete.Enabled = gvEmailCapture.RowCount > 0
+            btnCopyJob.Enabled = gvEmailCapture.RowCount > 0
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>The e-mail reminder jobs (GET_EMAILCONFIGURATION mode 0).</summary>
+    Private Sub FillEmailJobs()
+        Try
+            ShowList(gdEmailSetupConfig, gvAutoEmailConfig, objDB.storeProcedureDataTable("GET_EMAILCONFIGURATION", New ArrayList From {"MODE"}, New ArrayList From {0}),
+                     {"JOBNAME", "ISENABLE", "USERNAME", "LASTRUNDATE"},
+                     {My.Resources.frmAutoEmail_JobName, My.Resources.frmAutoEmail_enabled, My.Resources.frmAutoEmail_Owner, My.Resources.frmAutoEmail_LastRunDate})
+            btnEditRule.Enabled = gvAutoEmailConfig.RowCount > 0
+            btnDeleteRule.Enabled = gvAutoEmailConfig.RowCount > 0
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>The e-mails that could not be sent (GET_EMAILALERTQUEUELOG 'FAIL'), newest first.</summary>
+    Private Sub FillEmailLog()
+        Try
+            dtEmailLog = objDB.storeProcedureDataTable("GET_EMAILALERTQUEUELOG", New ArrayList From {"SENDSTATUS"}, New ArrayList From {"FAIL"})
+            ShowList(gdEmailLog, gvEmailLog, dtEmailLog, {"SRDATETIME", "EMAILTO", "EMAILSUBJECT", "EMAILCC", "EMAILBCC", "EMAILFROM"},
+                     {My.Resources.frmAutoEmail_Date, My.Resources.frmAutoEmail_To, My.Resources.frmAutoEmail_Subject, My.Resources.frmAutoEmail_Cc, My.Resources.frmAutoEmail_Bcc, My.Resources.Prop_FromEmail})
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub FillDataExport()
+        Try
+            ShowList(gdDataExport, gvDataExport, objDB.cmdDataTable("SELECT JOBID,JOBNAME,EXPORTTO,LASTFILEMODTIME FROM EXP_DATAEXPORTJOBS ORDER BY JOBNAME"),
+                     {"JOBNAME", "EXPORTTO", "LASTFILEMODTIME"}, {My.Resources.GridCap_JobName, My.Resources.Cap_Location, My.Resources.GridCap_Last_Run})
+            btnEditDataExport.Enabled = gvDataExport.RowCount > 0
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The users' certificates as frmCertificateConfig lists them: the valid ones (STATUS 0) with a
+    ''' tick column for revoking and a link to view each, or the others. The rows of UR0000 are the
+    ''' certificate authority's own and are left out.
+    ''' </summary>
+    Private Sub FillCertificates(ByVal current As Boolean)
+        Try
+            Dim dt As DataTable = New DataView(objDB.cmdDataTable("SELECT CRID,C.USERID,U.USERNAME,CRTNO,EXPIRY,COMMONNAME,EMAIL_ADD,STATUS,CRTFILE FROM CERTIFICATES C,USERMASTER U WHERE C.USERID=U.USERID AND C.USERID<>'UR0000' ORDER BY U.USERNAME"),
+                                               If(current, "STATUS=0", "STATUS<>0"), "", DataViewRowState.CurrentRows).ToTable
+            Dim caps As String() = {My.Resources.frmServer_gvUsers_Col_USERNAME_Cap, My.Resources.Digicert_commonname, My.Resources.Digicert_expiry}
+            If current Then
+                dt.Columns.Add("SELECT", GetType(Boolean))
+                dt.Columns.Add("CRT", GetType(String))
+                For Each dr As DataRow In dt.Rows
+                    dr("SELECT") = False
+                    dr("CRT") = My.Resources.Digicert_cert
+                Next
+                ShowList(gdDigCert_Current, gvDigCert_Current, dt, {"SELECT", "USERNAME", "COMMONNAME", "EXPIRY", "CRT"}, {" ", caps(0), caps(1), caps(2), " "})
+                gvDigCert_Current.OptionsBehavior.Editable = True
+                For Each gc As GridColumn In gvDigCert_Current.Columns
+                    gc.OptionsColumn.AllowEdit = gc.FieldName = "SELECT" OrElse gc.FieldName = "CRT"
+                Next
+                gvDigCert_Current.Columns("CRT").ColumnEdit = rephypDigCert
+                btnRevokeCert.Enabled = dt.Rows.Count > 0
+            Else
+                ShowList(gdDigCert_ExpRvk, gvDigCert_ExpRvk, dt, {"USERNAME", "COMMONNAME", "EXPIRY"}, caps)
+            End If
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The company certificate authority (the valid UR0000 row that signs the users' certificates) and
+    ''' how many valid user certificates there are, on the Digital Signatures page.
+    ''' </summary>
+    Private Sub FillDigitalCertificate()
+        Try
+            Dim dt As DataTable = objDB.cmdDataTable("SELECT COMMONNAME,EMAIL_ADD,EXPIRY FROM CERTIFICATES WHERE USERID='UR0000' AND STATUS=0")
+            If dt.Rows.Count > 0 Then
+                lblIssuedto.Text = dt.Rows(0)("COMMONNAME").ToString
+                lblEmail.Text = dt.Rows(0)("EMAIL_ADD").ToString
+                lblValidTill.Text = If(dt.Rows(0)("EXPIRY") Is DBNull.Value, "", CDate(dt.Rows(0)("EXPIRY")).ToShortDateString)
+                lblStatus.Text = My.Resources.Digicert_Status1
+            End If
+            lblNoofcerts.Text = CStr(objDB.cmdExecuteScalar("SELECT COUNT(*) FROM CERTIFICATES C,USERMASTER U WHERE C.USERID=U.USERID AND STATUS=0 AND C.USERID<>'UR0000'", False))
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub FillEForms()
+        Try
+            ShowList(gdEForms, gvEForms, objDB.cmdDataTable("SELECT FORMID,FORMNAME,FORMDESC FROM EFORM_MASTER ORDER BY FORMNAME"),
+                     {"FORMNAME", "FORMDESC"}, {My.Resources.Cap_Name, My.Resources.Cap_Desc})
+            btnEditEForm.Enabled = gvEForms.RowCount > 0
+            btnDeleteEForm.Enabled = gvEForms.RowCount > 0
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>The document types the SQL Server full-text search has filters for.</summary>
+    Private Sub FillDocTypes()
+        Try
+            ShowList(gdDocType, gvDocType, objDB.cmdDataTable("SELECT DOCUMENT_TYPE,MANUFACTURER,PATH FROM SYS.FULLTEXT_DOCUMENT_TYPES ORDER BY DOCUMENT_TYPE"),
+                     {"DOCUMENT_TYPE", "MANUFACTURER", "PATH"},
+                     {My.Resources.frmServer_gdDocType_Col_DOCUMENT_TYPE_Cap, My.Resources.frmServer_gdDocType_Col_MANUFACTURER_Cap, My.Resources.frmServer_gdDocType_Col_PATH_Cap})
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+#End Region
+
 End Class

@@ -1878,6 +1878,7 @@ Partial Public Class frmServer
         Me.trvleft.AppendNode(New Object() {"Email Reminder Jobs"}, -1, 72, 72, -1)
         Me.trvleft.AppendNode(New Object() {"Email Jobs"}, 28, 73, 73, -1)
         Me.trvleft.AppendNode(New Object() {"Email Log"}, 28, 74, 74, -1)
+        Me.trvleft.AppendNode(New Object() {"E-Forms"}, -1, 86, 86, -1)
         Me.trvleft.AppendNode(New Object() {"OCR"}, -1, 13, 13, -1)
         Me.trvleft.AppendNode(New Object() {"Full-Text Search"}, -1, 55, 55, -1)
         Me.trvleft.AppendNode(New Object() {"Audit Trail"}, -1, 45, 45, -1)

@@ -125,6 +125,14 @@ Partial Public Class frmServer
             EmailAlert1.LoadEmailAlertSettings()
             EmailSetup1.LoadEmailAlertSettings()
 
+            ' The user controls of the Users/Groups and User Connections branches take the same
+            ' connection; the login settings load as soon as theirs is set.
+            AdConfigUserControl1.ConnectionString = ConnectionString
+            DvUserLog.ControlUseAt = DVUser.DVUserModule.UseAt.Server
+            DvUserLog.ConnectionString = ConnectionString
+            DvLoginAttempts1.ControlUseAt = DVUser.DVUserModule.UseAt.Server
+            DvLoginAttempts1.ConnectionString = ConnectionString
+
 
             ' Columns are added on every load. Adding a name that already exists throws, so this
             ' must run only once for each table instance.
@@ -176,6 +184,9 @@ Partial Public Class frmServer
 
 
             CtlWFserver.ControlUseAt = 1
+            ' The list fills when its connection is set, so it gets the check editor for its Valid
+            ' column first.
+            CtlWFserver.chk = chk
             CtlWFserver.ConnectionString = ConnectionString
             CtlWFserver.UserID = strUserId
             CtlWFserver.HtmlFileLocation = WFHtmlFileLocation

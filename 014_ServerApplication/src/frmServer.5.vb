@@ -452,7 +452,7 @@ Partial Public Class frmServer
         docsAlert = New ServiceController("MelranexAlerts")
         Try
             docsFileServer.Refresh()
-            docsOCR.Refresh()
+            docsOCRSB.Refresh()
             If blnSQLhandleByUS Then
                 ' The SQL Server service is refreshed only when this application manages the
                 ' instance. MSSQL$MELRANEX is the service name of the named instance MELRANEX.

@@ -18,6 +18,7 @@ Partial Public Class frmServer
                     selectTab("SERVICE")
                 Case My.Resources.frmServer_trvLeft_Node2
                     selectTab("OCR")
+                    Display_OCR()
                 Case My.Resources.frmServer_trvLeft_Node3
 
                     selectTab("USER")
@@ -32,27 +33,35 @@ Partial Public Class frmServer
                     AdConfigUserControl1.ConnectionString = connectionString
                 Case My.Resources.frmServer_trvLeft_Node4
                     selectTab("USER")
+                    FillUsers()
                 Case My.Resources.frmServer_trvLeft_Node5
                     selectTab("GROUPS")
+                    FillGroups()
                 Case My.Resources.frmServer_trvLeft_Node6
                     AdConfigUserControl1.ConnectionString = connectionString
                     selectTab("AD")
                 Case My.Resources.frmServer_trvLeft_Node7
                     selectTab("PROFILE")
+                    FillProfile()
+                    FillProperties()
                 Case My.Resources.frmServer_trvLeft_Node8
                     selectTab("USERLOG")
                     e.Node.ExpandAll()
                     trvleft.SetFocusedNode(e.Node.Nodes.FirstNode)
                 Case My.Resources.frmServer_trvLeft_Node9
                     selectTab("WF")
+                    FillWatchFolders(False)
                 Case My.Resources.frmServer_trvLeft_Node9_1
                     selectTab("ADVANCEDIMPORT")
+                    FillWatchFolders(True)
                 Case My.Resources.frmServer_trvLeft_Node10
                     selectTab("AUDITTRAIL")
+                    filluser()
                 Case My.Resources.frmServer_trvLeft_Node11
                     selectTab("OTHER")
                 Case My.Resources.frmServer_trvLeft_Node12
                     selectTab("LICENCE")
+                    Licensekey("S")
                 Case My.Resources.frmServer_trvLeft_Node13
                     selectTab("ABOUT")
                 Case My.Resources.frmServer_trvLeft_Node14
@@ -61,6 +70,7 @@ Partial Public Class frmServer
                     trvleft.SetFocusedNode(e.Node.Nodes.FirstNode)
                 Case My.Resources.frmServer_trvLeft_Node15
                     selectTab("REPOSITORY")
+                    DefaultSetting()
 
                 Case My.Resources.frmServer_trvLeft_Node16
                     selectTab("EMAILALERT")
@@ -78,22 +88,27 @@ Partial Public Class frmServer
                     trvleft.SetFocusedNode(e.Node.Nodes.FirstNode)
                 Case My.Resources.frmServer_trvLeft_Node19
                     selectTab("BR")
+                    defaultSettingBackup()
                 Case My.Resources.frmServer_trvLeft_Node20
                     selectTab("RESTORE")
                 Case My.Resources.frmServer_trvLeft_Node22
                     selectTab("HP")
                 Case My.Resources.frmServer_trvLeft_Node23
                     selectTab("FS")
+                    FillDocTypes()
                 Case My.Resources.frmServer_trvLeft_Node21
                     selectTab("RT")
                 Case My.Resources.frmServer_trvLeft_Node32
                     selectTab("EX")
-                Case My.Resources.frmServer_trvLeft_NodeReport
+                    FillDataExport()
+                Case My.Resources.frmServer_trvLeft_NodeReport, My.Resources.frmServer_trvLeft_Node33
                     selectTab("REPORTS")
                 Case My.Resources.frmServer_trvLeft_Node34
                     selectTab("EXTERNALUSER")
+                    FillExternalUsers()
                 Case My.Resources.frmServer_trvLeft_Node35
                     selectTab("EMAILCAPTURE")
+                    FillEmailCapture()
                 Case My.Resources.frmServer_trvLeft_Node36
                     selectTab("AUTOEMAILSETUP")
 
@@ -107,16 +122,22 @@ Partial Public Class frmServer
                     selectTab("WORKFLOW")
                 Case My.Resources.frmServer_trvLeft_Node38
                     selectTab("AUTOEMAILSETUP")
+                    FillEmailJobs()
                 Case My.Resources.frmServer_trvLeft_Node39
                     selectTab("EMAILLOGTAB")
+                    FillEmailLog()
                 Case My.Resources.frmServer_trvLeft_Node40
                     selectTab("CONCURRENT")
+                    FillConcurrentUsers()
                 Case My.Resources.frmServer_trvLeft_Node41
                     selectTab("DIGITALCERTIFICATE")
+                    FillDigitalCertificate()
                 Case My.Resources.frmServer_trvLeft_Node42
                     selectTab("DIGITALCERT_CURRENT")
+                    FillCertificates(True)
                 Case My.Resources.frmServer_trvLeft_Node43
                     selectTab("DIGITALCERT_EXPIRED")
+                    FillCertificates(False)
                 Case My.Resources.frmServer_trvLeft_Node44
                     'user log connection
                     selectTab("USERLOG")
@@ -129,8 +150,16 @@ Partial Public Class frmServer
                     DvUserLog.FillConnectedUsers()
                 Case My.Resources.frmServer_trvLeft_Node46 'eForms
                     selectTab("EFORMS")
+                    FillEForms()
                 Case My.Resources.frmServer_trvLeft_Node47
                     selectTab("USERDEFAULTS")
+                    ' The defaults are read once; the control keeps its edits between visits.
+                    If Not blnShowUserDefaults Then
+                        DvUserDefaults1.ControlUseAt = dvUserDefaults.dvUserDefaults.UseAt.Server
+                        DvUserDefaults1.ConnectionString = ConnectionString
+                        DvUserDefaults1.InitiateUserDefault()
+                        blnShowUserDefaults = True
+                    End If
                 Case My.Resources.frmServer_trvLeft_Node48
                     selectTab("LOGINSETTINGS")
 

@@ -12,7 +12,6 @@ Imports System.Globalization
 Imports DevExpress.XtraEditors.Repository
 
 
-Imports OpenVault = JalraVex.clsVaultDoc
 Imports DevExpress.Utils
 
 Imports DevExpress.XtraTab

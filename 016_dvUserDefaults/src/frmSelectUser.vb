@@ -37,7 +37,7 @@ Public Class frmSelectUser
                 Case UseAt.Client
                     WriteLogError(LogLocation.Client, ex)
                 Case UseAt.Server
-                    WriteLogError(LogLocation.WebServer, ex)
+                    WriteLogError(LogLocation.Server, ex)
             End Select
         End Try
     End Sub
@@ -50,7 +50,7 @@ Public Class frmSelectUser
                 Case UseAt.Client
                     WriteLogError(LogLocation.Client, ex)
                 Case UseAt.Server
-                    WriteLogError(LogLocation.WebServer, ex)
+                    WriteLogError(LogLocation.Server, ex)
             End Select
         End Try
     End Sub
@@ -83,7 +83,7 @@ Public Class frmSelectUser
                 Case UseAt.Client
                     WriteLogError(LogLocation.Client, ex)
                 Case UseAt.Server
-                    WriteLogError(LogLocation.WebServer, ex)
+                    WriteLogError(LogLocation.Server, ex)
             End Select
         End Try
     End Sub
@@ -106,7 +106,7 @@ Public Class frmSelectUser
                 Case UseAt.Client
                     WriteLogError(LogLocation.Client, ex)
                 Case UseAt.Server
-                    WriteLogError(LogLocation.WebServer, ex)
+                    WriteLogError(LogLocation.Server, ex)
             End Select
         End Try
     End Sub

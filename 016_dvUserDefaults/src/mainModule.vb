@@ -12,7 +12,7 @@ Module mainModule
         Server = 1
     End Enum
     ''' <summary>
-    ''' Chooses whether the form error handlers log to the client or the web server. Client unless
+    ''' Chooses whether the form error handlers log to the client or the server. Client unless
     ''' changed.
     ''' </summary>
     Public _controlUseAt As UseAt = UseAt.Client

@@ -7,6 +7,11 @@ Public Module MainModule
 
     Public strUserName, strConnectMode, connectionString, openVaultMainNodeName As String
     Public objDB As clsSQLDBOperation
+    ''' <summary>
+    ''' Folder the job's attachments are downloaded to before a send (EmailJobConfig); the scheduled
+    ''' run (052) sets it.
+    ''' </summary>
+    Public strDownloadAttachmentPath As String
     Public Cl_En As CultureInfo = New CultureInfo("en-US", True)
     ''' <summary>
     ''' Chooses which icon resource and which log location are used. Defaults to Client.

@@ -50,9 +50,9 @@ Partial Public Class obveFen
                 klAttachOther.Enabled = True
             End If
         Catch ex As Exception
-            ' Only Client_Server and Server are logged. Any other value drops the exception
+            ' Only Client and Server are logged. Any other value drops the exception
             ' without a record.
-            If _controlUseAt = UseAt.Client_Server Then
+            If _controlUseAt = UseAt.Client Then
                 WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
@@ -68,7 +68,7 @@ Partial Public Class obveFen
                 klAttachOther.Enabled = True
             End If
         Catch ex As Exception
-            If _controlUseAt = UseAt.Client_Server Then
+            If _controlUseAt = UseAt.Client Then
                 WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)

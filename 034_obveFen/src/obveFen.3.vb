@@ -46,7 +46,7 @@ Partial Public Class obveFen
             connWait = New DevExpress.Utils.WaitDialogForm("", My.Resources.App_PleaseWait, New Size(170, 50))
             connWait.Show()
 
-            emailjobconfig = New EmailJobConfig
+            emailjobconfig = New EmailJobConfig.EmailJobConfig
 
             dtFolder.Columns.Add("FOLDERNAME")
             dtFolder.Columns.Add("FOLDERID")

@@ -172,7 +172,7 @@ Partial Public Class obveFen
 
             emailjobconfig.AttachmentFileNamePath = New List(Of String)
 
-            If Mode = EmailFileOpenMode.NEW_FILE Then
+            If Mode = EmailFileOpenMode.ADD Then
                 emailjobconfig.Lastrundate = DBNull.Value.ToString
             Else
                 ' LASTRUNDATE is formatted with style 101 (mm/dd/yyyy). A result whose text is
@@ -194,7 +194,7 @@ Partial Public Class obveFen
                 emailjobconfig.AttachmentFileNamePath.Add(dtDoc.Rows(i).Item("FILEPATH").ToString)
             Next
 
-            If Mode = EmailFileOpenMode.NEW_FILE Then
+            If Mode = EmailFileOpenMode.ADD Then
                 ' New jobs are owned by the current user; edits keep the stored Username as owner.
                 emailjobconfig.JobOwner = strUserID
             Else
@@ -215,10 +215,10 @@ Partial Public Class obveFen
             ObjWindowScheduler.MonthDay = cmbMonthDay.SelectedIndex
             ObjWindowScheduler.SendEmailInterval = cmbInterval.SelectedIndex
             ObjWindowScheduler.EmailResendTime = tmTime.Text.Trim
-            ObjWindowScheduler.blnCreateSchedule = If(Mode = EmailFileOpenMode.NEW_FILE, False, True)
+            ObjWindowScheduler.blnCreateSchedule = If(Mode = EmailFileOpenMode.ADD, False, True)
 
 
-            ObjWindowScheduler.OpenMode = If(Mode = EmailFileOpenMode.NEW_FILE, False, True)
+            ObjWindowScheduler.OpenMode = If(Mode = EmailFileOpenMode.ADD, False, True)
             ' In edit mode the task under previousTaskname is deleted before a new one is created.
             ' Without this, a renamed job would leave its old scheduled task running beside the
             ' new one.
@@ -232,8 +232,8 @@ Partial Public Class obveFen
             RaiseEvent DisplayErrorMessage("AES5") 'SAVED SUCCESSFULLY
             RaiseEvent CloseForm()
         Catch ex As Exception
-            If _controlUseAt = UseAt.ClientSide Then
-                WriteLogError(LogLocation.ClientSide, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -270,7 +270,7 @@ Partial Public Class obveFen
                 End If
             End If
 
-            If Mode = EmailFileOpenMode.NEW_FILE Then
+            If Mode = EmailFileOpenMode.ADD Then
                 If RowCount = 1 Then
                     cmbSendEmail.SelectedIndex = -1
                     cmbInterval.SelectedIndex = -1
@@ -373,8 +373,8 @@ Partial Public Class obveFen
                 End If
             End If
         Catch ex As Exception
-            If _controlUseAt = UseAt.ClientSide Then
-                WriteLogError(LogLocation.ClientSide, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -385,7 +385,7 @@ Partial Public Class obveFen
     Private Sub cmbRuleIndex_EditValueChanged(sender As Object, e As EventArgs) Handles cmbRuleIndex.EditValueChanged
         Try
             ' A new job enables the criteria controls; an edited job enables Next.
-            If Mode = EmailFileOpenMode.NEW_FILE Then
+            If Mode = EmailFileOpenMode.ADD Then
                 cmbSendEmail.Enabled = True
                 cmbExactlyUpto.Enabled = True
                 ckbAdditional.Enabled = True
@@ -394,8 +394,8 @@ Partial Public Class obveFen
                 btnNext.Enabled = True
             End If
         Catch ex As Exception
-            If _controlUseAt = UseAt.ClientSide Then
-                WriteLogError(LogLocation.ClientSide, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -407,8 +407,8 @@ Partial Public Class obveFen
         Try
             e.Effect = DragDropEffects.Move
         Catch ex As Exception
-            If _controlUseAt = UseAt.ClientSide Then
-                WriteLogError(LogLocation.ClientSide, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
@@ -503,8 +503,8 @@ Partial Public Class obveFen
                 End If
             End If
         Catch ex As Exception
-            If _controlUseAt = UseAt.ClientSide Then
-                WriteLogError(LogLocation.ClientSide, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If

@@ -46,9 +46,9 @@ Partial Public Class obveFen
             ' Errors go to the event log on the client and to the log file on the server. For any
             ' other _controlUseAt value nothing is written.
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Event_Log, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Logfile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Function
@@ -61,9 +61,9 @@ Partial Public Class obveFen
                 Me.RemoveAttachment()
             Catch ex As Exception
                 If _controlUseAt = UseAt.Client Then
-                    WriteLogError(LogLocation.Event_Log, ex)
+                    WriteLogError(LogLocation.Client, ex)
                 ElseIf _controlUseAt = UseAt.Server Then
-                    WriteLogError(LogLocation.Logfile, ex)
+                    WriteLogError(LogLocation.Server, ex)
                 End If
             End Try
         End If
@@ -89,9 +89,9 @@ Partial Public Class obveFen
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Event_Log, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Logfile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -106,9 +106,9 @@ Partial Public Class obveFen
             previousFocus = sender
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Event_Log, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Logfile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -118,9 +118,9 @@ Partial Public Class obveFen
             previousFocus = sender
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Event_Log, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Logfile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -130,9 +130,9 @@ Partial Public Class obveFen
             previousFocus = sender
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Event_Log, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Logfile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -142,9 +142,9 @@ Partial Public Class obveFen
             previousFocus = sender
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Event_Log, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Logfile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -154,9 +154,9 @@ Partial Public Class obveFen
             previousFocus = sender
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Event_Log, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Logfile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -166,9 +166,9 @@ Partial Public Class obveFen
             previousFocus = sender
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Event_Log, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Logfile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -178,9 +178,9 @@ Partial Public Class obveFen
             previousFocus = sender
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Event_Log, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Logfile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -190,9 +190,9 @@ Partial Public Class obveFen
             previousFocus = sender
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Event_Log, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Logfile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -253,9 +253,9 @@ Partial Public Class obveFen
             ' After logging, the function falls through and returns Nothing rather than an empty
             ' string.
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Event_Log, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Logfile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Function
@@ -305,9 +305,9 @@ Partial Public Class obveFen
             Return res
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Event_Log, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Logfile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Function
@@ -326,9 +326,9 @@ Partial Public Class obveFen
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Event_Log, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Logfile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -343,9 +343,9 @@ Partial Public Class obveFen
             Return time.Substring(3, 5)
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Event_Log, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Logfile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Function
@@ -399,9 +399,9 @@ Partial Public Class obveFen
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Event_Log, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Logfile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub
@@ -442,9 +442,9 @@ Partial Public Class obveFen
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Event_Log, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Logfile, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
         End Try
     End Sub

@@ -235,10 +235,10 @@ Partial Public Class obveFen
             ' the picker unchanged.
             lkpAddIndexes.ToolTip = lkpAddIndexes.Text
         Catch ex As Exception
-            ' If _controlUseAt is neither Windows nor Server, the exception is swallowed without
+            ' If _controlUseAt is neither Client nor Server, the exception is swallowed without
             ' any log entry.
-            If _controlUseAt = UseAt.Windows Then
-                WriteLogError(ModMain.LogLocation.Windows, ex)
+            If _controlUseAt = UseAt.Client Then
+                WriteLogError(ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(ModMain.LogLocation.Server, ex)
             End If

@@ -52,7 +52,7 @@ Partial Public Class obveFen
     Private Sub cmbRunat_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbRunat.SelectedIndexChanged
         Try
             Select Case Mode
-                Case EmailFileOpenMode.Create
+                Case EmailFileOpenMode.ADD
 
             End Select
 
@@ -122,7 +122,7 @@ Partial Public Class obveFen
     Private Sub cmbMonthDay_EditValueChanged(sender As Object, e As EventArgs) Handles cmbMonthDay.EditValueChanged
         Try
             Select Case Mode
-                Case EmailFileOpenMode.Create
+                Case EmailFileOpenMode.ADD
 
             End Select
             setSchedule = True
@@ -139,7 +139,7 @@ Partial Public Class obveFen
     Private Sub cmbWeekDay_EditValueChanged(sender As Object, e As EventArgs) Handles cmbWeekDay.EditValueChanged
         Try
             Select Case Mode
-                Case EmailFileOpenMode.Create
+                Case EmailFileOpenMode.ADD
 
             End Select
             setSchedule = True

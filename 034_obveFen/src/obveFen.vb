@@ -28,7 +28,7 @@ Partial Public Class obveFen
     ''' </summary>
     Dim dtFolder As New DataTable
     Dim dtDoc As New DataTable
-    Private emailjobconfig As EmailJobConfig
+    Private emailjobconfig As EmailJobConfig.EmailJobConfig
     ''' <summary>
     ''' Declare Auto binds to the Unicode LogonUserW entry point on current Windows. phToken holds a
     ''' handle only when the call returns True.

@@ -192,6 +192,100 @@ Public Module DVUserModule
             Return ""
         End Try
     End Function
+
+    ''' <summary>
+    ''' Opens objDB on a non-empty connection string, closing the one before; the user and group controls share it.
+    ''' </summary>
+    Friend Sub ConnectDB(ByVal connectionString As String)
+        Try
+            If connectionString <> "" Then
+                If objDB IsNot Nothing Then objDB.closeConnection()
+                objDB = New DBOperation.clsSQLDBOperation(connectionString)
+            End If
+        Catch ex As Exception
+            LogError(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Sets where the controls run and picks the window icon for it.
+    ''' </summary>
+    Friend Sub SetUseAt(ByVal value As UseAt)
+        _controlUseAt = value
+        If value = UseAt.Client Then
+            newImage = New Icon(Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(GetType(DVUserModule), "AppIconClient.ico"))
+        ElseIf value = UseAt.Server Then
+            newImage = New Icon(Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(GetType(DVUserModule), "AppIcon.ico"))
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Logs to the client or server log by ControlUseAt (other places log nothing) and shows the error when show_error is on.
+    ''' </summary>
+    Friend Sub LogError(ByVal ex As Exception)
+        If _controlUseAt = UseAt.Client Then
+            WriteLogError(LogLocation.Client, ex)
+        ElseIf _controlUseAt = UseAt.Server Then
+            WriteLogError(LogLocation.Server, ex)
+        End If
+        If show_error Then MessageBox.Show(ex.ToString)
+    End Sub
+
+    ''' <summary>
+    ''' True when a live internal or external user other than uid already has this name, ignoring case.
+    ''' </summary>
+    Friend Function UserNameTaken(ByVal uname As String, ByVal uid As String) As Boolean
+        Return CInt(objDB.storeProcedureScalar("CHECKUSERNAME", New ArrayList From {"UNAME", "UID"}, New ArrayList From {uname, uid})) > 0
+    End Function
+
+    ''' <summary>
+    ''' True when the licence has no room for one more user of this kind: a read-only user against readOnlyLimit,
+    ''' a named user (openFor 0) against namedLimit. Concurrent users (openFor 1) are not counted here.
+    ''' </summary>
+    Friend Function UserLimitReached(ByVal readOnlyUser As Boolean, ByVal openFor As Integer, ByVal namedLimit As Integer, ByVal readOnlyLimit As Integer) As Boolean
+        If readOnlyUser Then
+            Return CInt(objDB.cmdExecuteScalar("SELECT COUNT(USERID) FROM USERMASTER WHERE DELFLAG='1' AND READONLYUSER = 'True'", False)) >= readOnlyLimit
+        ElseIf openFor = 0 Then
+            Return CInt(objDB.cmdExecuteScalar("SELECT COUNT(USERID) FROM USERMASTER WHERE DELFLAG='1' AND USERTYPE = 0 AND READONLYUSER = 'False'", False)) >= namedLimit
+        End If
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Adds (intSaveMode 1) or updates (2) a user through UPDATEUSER in a transaction and returns its USERID.
+    ''' groups holds each group id followed by a comma; upass is kept only when adding.
+    ''' </summary>
+    Friend Function SaveUser(ByVal intSaveMode As Integer, ByVal authType As Boolean, ByVal uname As String, ByVal upass As String, ByVal fullName As String,
+                             ByVal email As String, ByVal desc As String, ByVal groups As String, ByVal appRight As String, ByVal active As Boolean,
+                             ByVal uid As String, ByVal readOnlyUser As Boolean, ByVal allowWeb As Boolean, ByVal userType As Integer) As String
+        Dim arrParamIn As New ArrayList, arrValueIn As New ArrayList, arrDirIn As New ArrayList, arrTypeIn As New ArrayList, arrSizeIn As New ArrayList
+        Dim arrOut As New ArrayList
+        ' The lists line up by index; direction 3 (InputOutput) brings the new USERID back.
+        arrParamIn.Add("INTID") : arrValueIn.Add(intSaveMode) : arrDirIn.Add(1) : arrTypeIn.Add(SqlDbType.Int) : arrSizeIn.Add(1)
+        arrParamIn.Add("AUTHTYPE") : arrValueIn.Add(authType) : arrDirIn.Add(1) : arrTypeIn.Add(SqlDbType.Bit) : arrSizeIn.Add(1)
+        arrParamIn.Add("UNAME") : arrValueIn.Add(uname) : arrDirIn.Add(1) : arrTypeIn.Add(SqlDbType.NVarChar) : arrSizeIn.Add(uname.Length)
+        arrParamIn.Add("UPASS") : arrValueIn.Add(upass) : arrDirIn.Add(1) : arrTypeIn.Add(SqlDbType.NVarChar) : arrSizeIn.Add(upass.Length)
+        arrParamIn.Add("UFULLNAME") : arrValueIn.Add(fullName) : arrDirIn.Add(1) : arrTypeIn.Add(SqlDbType.NVarChar) : arrSizeIn.Add(fullName.Length)
+        arrParamIn.Add("UEMAIL") : arrValueIn.Add(email) : arrDirIn.Add(1) : arrTypeIn.Add(SqlDbType.NVarChar) : arrSizeIn.Add(email.Length)
+        arrParamIn.Add("UDESC") : arrValueIn.Add(desc) : arrDirIn.Add(1) : arrTypeIn.Add(SqlDbType.NVarChar) : arrSizeIn.Add(desc.Length)
+        arrParamIn.Add("GID") : arrValueIn.Add(groups) : arrDirIn.Add(1) : arrTypeIn.Add(SqlDbType.VarChar) : arrSizeIn.Add(groups.Length)
+        arrParamIn.Add("APPRIGHT") : arrValueIn.Add(appRight) : arrDirIn.Add(1) : arrTypeIn.Add(SqlDbType.VarChar) : arrSizeIn.Add(appRight.Length)
+        arrParamIn.Add("OVERRIDEUSER") : arrValueIn.Add(DBNull.Value) : arrDirIn.Add(1) : arrTypeIn.Add(SqlDbType.Char) : arrSizeIn.Add(6)
+        arrParamIn.Add("ACTIVE") : arrValueIn.Add(active) : arrDirIn.Add(1) : arrTypeIn.Add(SqlDbType.Bit) : arrSizeIn.Add(1)
+        arrParamIn.Add("UID") : arrValueIn.Add(If(intSaveMode = 1, "0", uid)) : arrDirIn.Add(3) : arrTypeIn.Add(SqlDbType.Char) : arrSizeIn.Add(6)
+        arrParamIn.Add("READONLYUSER") : arrValueIn.Add(readOnlyUser) : arrDirIn.Add(1) : arrTypeIn.Add(SqlDbType.Bit) : arrSizeIn.Add(1)
+        arrParamIn.Add("ALLOWWEBACCESS") : arrValueIn.Add(allowWeb) : arrDirIn.Add(1) : arrTypeIn.Add(SqlDbType.Bit) : arrSizeIn.Add(1)
+        arrParamIn.Add("USERTYPE") : arrValueIn.Add(userType) : arrDirIn.Add(1) : arrTypeIn.Add(SqlDbType.TinyInt) : arrSizeIn.Add(1)
+        objDB.BeginTran()
+        Try
+            objDB.storeProcedureNonQuery("UPDATEUSER", arrParamIn, arrValueIn, arrDirIn, arrOut, arrTypeIn, arrSizeIn)
+            objDB.CommitTran()
+        Catch
+            If objDB.blnTran Then objDB.RollbackTran()
+            Throw
+        End Try
+        Return arrOut(0).ToString.Trim
+    End Function
 End Module
 
 ''' <summary>

@@ -319,7 +319,8 @@ Public Class CustomFieldsControl
             End If
             dsFl_CF.Tables("CUSTOMFIELDS").AcceptChanges()
 
-            Dim drnew = dsFl_CF.Tables("CUSTOMFIELDS").AsEnumerable.Select(Function(n) n).Where(Function(f) f("RECOID") = srcdocid)
+            ' Taken as a list first: the rows are added to the table that the query reads.
+            Dim drnew = dsFl_CF.Tables("CUSTOMFIELDS").AsEnumerable.Select(Function(n) n).Where(Function(f) f("RECOID") = srcdocid).ToList
             If drnew.Count > 0 Then
                 For Each it As DataRow In drnew
                     Dim row As DataRow

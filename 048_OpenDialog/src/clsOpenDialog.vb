@@ -1,4 +1,4 @@
-Imports GalbeRio = GalbeRio.ModMain
+Imports GalbeRio.ModMain
 Imports DevExpress.Utils
 Imports DevExpress.XtraEditors
 Imports DevExpress.XtraEditors.Controls

@@ -436,12 +436,12 @@ Partial Public Class frmImport
                 ' appended as a chain. Each new node becomes the parent of the next, tagged
                 ' "C:\Data" and then "C:\Data\In". Replace collapses the "\\" that appears after
                 ' the root.
-                Dim arr1() As String = DefaultLocation.Split("\")
+                Dim arr1() As String = DefaultLocation.Split(IO.Path.DirectorySeparatorChar)
                 Dim chnode As DevExpress.XtraTreeList.Nodes.TreeListNode
 
                 Dim mydrives() As String = Directory.GetLogicalDrives()
                 For Each d As String In mydrives
-                    If arr1(0).ToUpper(Cl_En) & "\" = d.ToUpper(Cl_En) Then
+                    If arr1(0).ToUpper(Cl_En) & IO.Path.DirectorySeparatorChar = d.ToUpper(Cl_En) Then
                         trvDir.FocusedNode = ndMyComp
                         SetNode(trvDir.FocusedNode, d)
                         Exit For
@@ -453,8 +453,8 @@ Partial Public Class frmImport
                     chnode = trvDir.AppendNode(New Object() {arr1(i)}, trvDir.FocusedNode.Id, -1, -1, _iconIndex)
                     chnode.HasChildren = True
 
-                    chnode.Tag = Replace(trvDir.FocusedNode.Item(1) & "\" & arr1(i), "\\", "\")
-                    chnode.Item(1) = Replace(trvDir.FocusedNode.Item(1) & "\" & arr1(i), "\\", "\")
+                    chnode.Tag = Replace(trvDir.FocusedNode.Item(1) & IO.Path.DirectorySeparatorChar & arr1(i), IO.Path.DirectorySeparatorChar & IO.Path.DirectorySeparatorChar, IO.Path.DirectorySeparatorChar)
+                    chnode.Item(1) = Replace(trvDir.FocusedNode.Item(1) & IO.Path.DirectorySeparatorChar & arr1(i), IO.Path.DirectorySeparatorChar & IO.Path.DirectorySeparatorChar, IO.Path.DirectorySeparatorChar)
                     prvnode = trvDir.FocusedNode
                     trvDir.SetFocusedNode(chnode)
                 Next

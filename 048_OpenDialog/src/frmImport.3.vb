@@ -19,7 +19,6 @@ Partial Public Class frmImport
     Inherits DevExpress.XtraEditors.XtraForm
 
 #Region "Variables"
-    Dim _iconIndex As Integer
 
 #End Region
 
@@ -490,7 +489,7 @@ Partial Public Class frmImport
                         ' Keeps the text after the last backslash. For example, "C:\Data\Reports"
                         ' gives "Reports", while a root such as "C:\" gives "", so the node's
                         ' display text is used instead.
-                        spath = spath.Substring(spath.LastIndexOf("\") + 1)
+                        spath = spath.Substring(spath.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
                         _iconIndex = GetIconIDX("FD", "")
                         If spath = "" Then
                             setimage(trvDir.FocusedNode.GetValue(0), _iconIndex)

@@ -10,8 +10,6 @@ Imports System.Windows.Forms
 
 Partial Public Class frmImport
     Inherits DevExpress.XtraEditors.XtraForm
-    Private strdfid As String
-    Private strdfname As String
 
     Private Sub imgcmbDir_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DirectoryImageComboBox.KeyUp
         Try
@@ -597,7 +595,7 @@ Partial Public Class frmImport
                     Next
                     Path = trvDir.FocusedNode.Tag.ToString
                     ' The label is the last path segment, e.g. "C:\Data\Reports" shows "Reports".
-                    Path = Path.Substring(Path.LastIndexOf("\") + 1)
+                    Path = Path.Substring(Path.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
                     _iconIndex = GetIconIDX("FD", "")
                     setimage(Path, _iconIndex)
                     Childfolder(trvDir.FocusedNode.Tag.ToString)

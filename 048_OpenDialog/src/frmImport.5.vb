@@ -86,7 +86,7 @@ Partial Public Class frmImport
                 ' becomes PrevItemNo. A marker tag like "MD" has no backslash and counts in full.
                 If ItemNo <> 0 Then
                     PrevItemNo = ItemNo
-                ElseIf Len(FileListView.GetItemAt(e.X, e.Y).Tag.ToString.Substring(FileListView.GetItemAt(e.X, e.Y).Tag.ToString.LastIndexOf("\") + 1)) > 0 Then
+                ElseIf Len(FileListView.GetItemAt(e.X, e.Y).Tag.ToString.Substring(FileListView.GetItemAt(e.X, e.Y).Tag.ToString.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)) > 0 Then
                     PrevItemNo = CShort(FileListView.GetItemAt(e.X, e.Y).Index)
                 End If
             End If
@@ -261,7 +261,7 @@ Partial Public Class frmImport
             'get icon for folder
             _iconIndex = GetIconIDX("FD", "")
             For Each strDesktopname In strItem
-                itm = New ListViewItem(strDesktopname.Substring(strDesktopname.LastIndexOf("\") + 1))
+                itm = New ListViewItem(strDesktopname.Substring(strDesktopname.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1))
                 itm.Tag = strDesktopname
                 itm.SubItems.Add("") : itm.SubItems.Add("File Folder")  'setting type herw 
                 itm.SubItems.Add(Directory.GetCreationTime(strDesktopname).ToString)
@@ -271,7 +271,7 @@ Partial Public Class frmImport
             Next
 
             For Each strflname As String In strFiles
-                strname = strflname.Substring(strflname.LastIndexOf("\") + 1)
+                strname = strflname.Substring(strflname.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
 
                 ' Only files accepted by FilterExtension are listed. Folders are never filtered.
                 If FilterExtension(strname) = True Then
@@ -343,7 +343,7 @@ Partial Public Class frmImport
                 If GetAttr(strname) <> (FileAttribute.ReadOnly Or FileAttribute.Hidden Or FileAttribute.Directory) _
                     And GetAttr(strname) <> (FileAttribute.Hidden Or FileAttribute.System Or FileAttribute.Directory) _
                     And GetAttr(strname) <> (FileAttribute.Hidden Or FileAttribute.Directory) Then
-                    itm = New ListViewItem(strname.Substring(strname.LastIndexOf("\") + 1))
+                    itm = New ListViewItem(strname.Substring(strname.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1))
                     itm.ImageIndex = _iconIndex
                     itm.Tag = strname
                     itm.SubItems.Add("") : itm.SubItems.Add("File Folder")  'setting type herw 
@@ -355,7 +355,7 @@ Partial Public Class frmImport
             For Each strflname1 As String In strFiles
                 ' Likewise, only files whose sole attribute is System are skipped.
                 If GetAttr(strflname1) = FileAttribute.System Then Continue For
-                Strtype = strflname1.Substring(strflname1.LastIndexOf("\") + 1)
+                Strtype = strflname1.Substring(strflname1.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
                 If FilterExtension(Strtype) = True Then
                     itm = New ListViewItem(Strtype)
                     itm.Tag = strflname1
@@ -541,7 +541,7 @@ Partial Public Class frmImport
             _iconIndex = GetIconIDX("FD", "")
             For Each strname As String In X
                 Dim nd As TreeListNode
-                nd = trvDir.AppendNode(New Object() {strname.Substring(strname.LastIndexOf("\") + 1)}, dtfnode.Id, -1, -1, _iconIndex)
+                nd = trvDir.AppendNode(New Object() {strname.Substring(strname.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)}, dtfnode.Id, -1, -1, _iconIndex)
                 nd.Tag = strname
                 nd.Item(1) = strname
             Next

@@ -25,7 +25,7 @@ Partial Public Class frmImport
                 strdfid = FileListView.SelectedItems(0).Tag.ToString
                 ' Keeps only the last path segment for display, so "C:\Data\Reports" gives
                 ' "Reports" but a drive root such as "C:\" gives an empty string.
-                strdfid = strdfid.Substring(strdfid.LastIndexOf("\") + 1)
+                strdfid = strdfid.Substring(strdfid.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
                 ' A non-empty strNewFolderPath that differs from the selected item's path takes
                 ' precedence as the folder to open. The navigation bar click resets it to "".
                 If strNewFolderPath.Length <> 0 Then

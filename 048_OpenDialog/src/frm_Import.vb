@@ -17,10 +17,6 @@ Imports System.Data.SqlClient
 Partial Public Class frmImport
     Inherits DevExpress.XtraEditors.XtraForm
 
-    Private strdrname As String
-
-    Private strnew As String
-
     Private Delegate Sub DISPLAY()
 
     ''' <summary>
@@ -54,7 +50,7 @@ Partial Public Class frmImport
 
                 ' Keeps everything up to and including the last backslash; "C:\Docs\a.txt" becomes
                 ' "C:\Docs\".
-                strdrname = strdrname.Substring(0, strdrname.LastIndexOf("\") + 1)
+                strdrname = strdrname.Substring(0, strdrname.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
 
                 Directory.CreateDirectory(strdrname + strnew)
 
@@ -136,7 +132,7 @@ Partial Public Class frmImport
 
             End If
 
-            strdrname = strdrname.Substring(0, strdrname.LastIndexOf("\") + 1)
+            strdrname = strdrname.Substring(0, strdrname.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
 
             Directory.CreateDirectory(strdrname & tempstr)
 
@@ -230,8 +226,8 @@ Partial Public Class frmImport
 
             ' Adds a backslash only when the focused path lacks one, so a root such as "C:\" does
             ' not get a doubled separator.
-            If Not trvDir.FocusedNode(1).ToString().EndsWith("\") Then
-                strNewFolderPath = trvDir.FocusedNode(1).ToString() & "\" & strnew
+            If Not trvDir.FocusedNode(1).ToString().EndsWith(IO.Path.DirectorySeparatorChar) Then
+                strNewFolderPath = trvDir.FocusedNode(1).ToString() & IO.Path.DirectorySeparatorChar & strnew
             Else
                 strNewFolderPath = trvDir.FocusedNode(1).ToString() & strnew
             End If
@@ -312,7 +308,7 @@ Partial Public Class frmImport
     ''' Remembers the selected indexes and paints those items silver so the selection stays visible
     ''' while the list has no focus. SetDefaultColor reverses this.
     ''' </summary>
-    Private Sub lvdrfl_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lvdrfl_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FileListView.LostFocus
 
         Dim intcount As Integer
 
@@ -495,7 +491,7 @@ Partial Public Class frmImport
 
         Catch ex As Exception
 
-            WriteLogError(LogLocation.Components, ex)
+            WriteLogError(LogLocation.Client, ex)
 
         End Try
 
@@ -843,8 +839,8 @@ Module mainModule
                 Pattern = Pattern.Replace("""", """""")
                 Pattern = "([" + Pattern + "])"
 
-                Dim oRegEx As Text.RegularExpressions.Regex = New Text.RegularExpressions.Regex(Pattern)
-                Dim oRegExMatch As Text.RegularExpressions.Match = oRegEx.Match(StrValue)
+                Dim oRegEx As System.Text.RegularExpressions.Regex = New System.Text.RegularExpressions.Regex(Pattern)
+                Dim oRegExMatch As System.Text.RegularExpressions.Match = oRegEx.Match(StrValue)
                 If oRegExMatch.Success Then
                     Checkstring = True
                 Else
@@ -962,7 +958,7 @@ Module mainModule
         Try
             ' The icon is read from the embedded resource "AppIcon.ico" in mainModule's namespace.
             ' Any error is ignored, and the form keeps its current icon.
-            newImage = New Drawing.Icon(Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(GetType(mainModule), "AppIcon.ico"))
+            newImage = New System.Drawing.Icon(Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(GetType(mainModule), "AppIcon.ico"))
             frm.Icon = newImage
             OptimizeMemory()
         Catch ex As Exception

@@ -215,7 +215,7 @@ Public Class ctlDocumentNotes
             CloseConnection()
             objDB = New DBOperation.clsSQLDBOperation(ConnectionString)
         Catch ex As Exception
-            WriteLogError(LogLocation.AppLog, ex)
+            WriteLogError(LogLocation.Client, ex)
         End Try
     End Sub
 
@@ -226,7 +226,7 @@ Public Class ctlDocumentNotes
                 objDB = Nothing
             End If
         Catch ex As Exception
-            WriteLogError(LogLocation.AppLog, ex)
+            WriteLogError(LogLocation.Client, ex)
         End Try
     End Sub
 
@@ -234,7 +234,7 @@ Public Class ctlDocumentNotes
         Try
             ShowNotes()
         Catch ex As Exception
-            WriteLogError(LogLocation.AppLog, ex)
+            WriteLogError(LogLocation.Client, ex)
         End Try
 
     End Sub

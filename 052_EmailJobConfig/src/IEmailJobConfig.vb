@@ -97,7 +97,7 @@ Public Interface IEmailJobConfig
     Function getAllProfile() As DataTable
     Function getDateProperties(ByVal profilename As String) As DataTable
     Sub GetDetails(ByVal JobId As Integer)
-    Function SaveJob(ByVal mode As EmailJobConfig.Main_Module.EmailFileOpenMode, Optional ByVal EmailJobConfig As EmailJobConfig.EmailJobConfig = Nothing) As Boolean
+    Function SaveJob(ByVal mode As EmailFileOpenMode, Optional ByVal EmailJobConfig As EmailJobConfig.EmailJobConfig = Nothing) As Boolean
     Sub setTaskSchedular()
     Function getFileID(ByVal dtf As Integer, ByVal ProfileId As String, ByVal Propertyid As String, ByVal dwm As Integer, ByVal l As Integer) As DataTable
     ''' <summary>

@@ -88,7 +88,7 @@ Public Class dvFilenameTemplateListing
                 objDB = New DBOperation.clsSQLDBOperation(ConnectionString)
             End If
         Catch eR As Exception
-            WriteLogError(ModMain.LogLocation.All, eR)
+            WriteLogError(ModMain.LogLocation.Client, eR)
             Exit Sub
         End Try
     End Sub
@@ -101,7 +101,7 @@ Public Class dvFilenameTemplateListing
                 objDB = Nothing
             End If
         Catch eR As Exception
-            WriteLogError(ModMain.LogLocation.All, eR)
+            WriteLogError(ModMain.LogLocation.Client, eR)
             Exit Sub
         End Try
     End Sub
@@ -180,7 +180,7 @@ Public Class dvFilenameTemplateListing
             lkpProfile.Properties.View.Columns("DESC").SortOrder = DevExpress.Data.ColumnSortOrder.Ascending
 
         Catch Ex As Exception
-            WriteLogError(ModMain.LogLocation.All, Ex)
+            WriteLogError(ModMain.LogLocation.Client, Ex)
             Exit Sub
         Finally
             ArrPName = Nothing
@@ -312,7 +312,7 @@ Public Class dvFilenameTemplateListing
             Next
             Return strFilename
         Catch ex As Exception
-            WriteLogError(ModMain.LogLocation.All, ex)
+            WriteLogError(ModMain.LogLocation.Client, ex)
             Return ""
         End Try
 
@@ -336,7 +336,7 @@ Public Class dvFilenameTemplateListing
                 End If
             End If
         Catch ex As Exception
-            WriteLogError(ModMain.LogLocation.All, ex)
+            WriteLogError(ModMain.LogLocation.Client, ex)
         End Try
     End Sub
 #End Region
@@ -346,7 +346,7 @@ Public Class dvFilenameTemplateListing
         Try
             ShowDropdownPopup()
         Catch ex As Exception
-            WriteLogError(ModMain.LogLocation.All, ex)
+            WriteLogError(ModMain.LogLocation.Client, ex)
         End Try
     End Sub
     Private Sub lkpProfile_CloseUp(sender As Object, e As DevExpress.XtraEditors.Controls.CloseUpEventArgs) Handles lkpProfile.CloseUp
@@ -356,7 +356,7 @@ Public Class dvFilenameTemplateListing
 
 
         Catch ex As Exception
-            WriteLogError(ModMain.LogLocation.All, ex)
+            WriteLogError(ModMain.LogLocation.Client, ex)
         End Try
     End Sub
 
@@ -374,7 +374,7 @@ Public Class dvFilenameTemplateListing
             Me.Height = lkpProfile.Height
 
         Catch ex As Exception
-            WriteLogError(ModMain.LogLocation.All, ex)
+            WriteLogError(ModMain.LogLocation.Client, ex)
         End Try
     End Sub
 
@@ -385,7 +385,7 @@ Public Class dvFilenameTemplateListing
                 DvFilenameTemplate1.ProfileID = ProfileID
             End If
         Catch ex As Exception
-            WriteLogError(ModMain.LogLocation.All, ex)
+            WriteLogError(ModMain.LogLocation.Client, ex)
         End Try
     End Sub
 #End Region

@@ -28,6 +28,7 @@ namespace SqlServerStandIn
                 case "INSERT":
                     if (!t[1].Is("INTO")) t.Insert(1, new Tok(K.W, "INTO"));
                     if (t.FindIndex(x => x.Is("EXEC") || x.Is("EXECUTE")) is int ex && ex > 0) throw new SqlError(50000, "INSERT ... EXEC is not supported by the stand-in.");
+                    DateValues(s, t);
                     return rw.Run(t);
                 case "DELETE":
                     if (!t[1].Is("FROM")) t.Insert(1, new Tok(K.W, "FROM"));
@@ -93,6 +94,25 @@ namespace SqlServerStandIn
                     }
                 case "MERGE": throw new SqlError(50000, "MERGE is not supported by the stand-in.");
                 default: return null; // GRANT, DENY, REVOKE, RECONFIGURE, CHECKPOINT, DBCC, ...
+            }
+        }
+
+        // Text given for a datetime column in INSERT ... VALUES is stored as a date, as SQL Server converts it.
+        static void DateValues(Session s, List<Tok> t)
+        {
+            int open = t.FindIndex(x => x.IsOp("(")), vals = t.FindIndex(x => x.Is("VALUES"));
+            if (open < 0 || vals < open) return;
+            var cols = Rewriter.Args(t, open + 1, t.FindIndex(open, x => x.IsOp(")"))).Select(a => t[a.e - 1].S).ToList();
+            for (int i = vals + 1; i < t.Count && t[i].IsOp("(");)
+            {
+                int close = i, d = 0;
+                for (; close < t.Count; close++) if (t[close].IsOp("(")) d++; else if (t[close].IsOp(")") && --d == 0) break;
+                var args = Rewriter.Args(t, i + 1, close);
+                for (int k = 0; k < args.Count && k < cols.Count; k++)
+                    if (args[k].e - args[k].s == 1 && t[args[k].s].K == K.S && t[args[k].s].S.Any(char.IsDigit) && s.DateColumns().Contains(cols[k])
+                        && DateTime.TryParse(t[args[k].s].S, Values.Inv, System.Globalization.DateTimeStyles.AllowWhiteSpaces, out var dt))
+                        t[args[k].s] = new Tok(K.S, dt.ToString(Values.DateFmt, Values.Inv));
+                i = close + 1; if (i < t.Count && t[i].IsOp(",")) i++;
             }
         }
 

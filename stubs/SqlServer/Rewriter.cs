@@ -122,6 +122,9 @@ namespace SqlServerStandIn
             // 'True'/'False' compared with or set into a bit column is 1/0, as SQL Server converts it
             if (k.K == K.S && (k.U == "TRUE" || k.U == "FALSE") && it.S >= 2 && (t[it.S - 1].IsOp("=") || t[it.S - 1].IsOp("<>") || t[it.S - 1].IsOp("!=")) && t[it.S - 2].IsName && S.BitColumns().Contains(t[it.S - 2].S))
                 return k.U == "TRUE" ? "1" : "0";
+            // text compared with a datetime column is converted to a datetime, as SQL Server does ('MM-dd-yyyy' and the like)
+            if (k.K == K.S && DateOperand(t, it.S) && k.S.Any(char.IsDigit) && DateTime.TryParse(k.S, Values.Inv, System.Globalization.DateTimeStyles.AllowWhiteSpaces, out var dt))
+                return Lit(dt.ToString(Values.DateFmt, Values.Inv));
             if (k.IsOp("("))
             {
                 var inner = t.Skip(it.S + 1).Take(it.E - it.S - 2).ToList();
@@ -140,6 +143,23 @@ namespace SqlServerStandIn
             }
             if (j < it.E) return Call(parts.Last().U, parts, t, j, it.E - 1);
             return Name(parts);
+        }
+
+        static bool CmpOp(Tok k) => k.K == K.Op && (k.S == "=" || k.S == "<>" || k.S == "!=" || k.S == "<" || k.S == ">" || k.S == "<=" || k.S == ">=");
+
+        // The literal at i stands beside a datetime column: col op 'x', 'x' op col, col BETWEEN 'x' AND 'y'.
+        bool DateOperand(List<Tok> t, int i)
+        {
+            bool Col(int j) => j >= 0 && j < t.Count && t[j].IsName && !(j + 1 < t.Count && t[j + 1].IsOp(".")) && S.DateColumns().Contains(t[j].S);
+            if (i >= 2 && (CmpOp(t[i - 1]) || t[i - 1].Is("BETWEEN")) && Col(i - 2)) return true;
+            if (i >= 4 && t[i - 1].Is("AND") && t[i - 2].K == K.S && t[i - 3].Is("BETWEEN") && Col(i - 4)) return true;
+            if (i + 2 < t.Count && CmpOp(t[i + 1]))
+            {
+                int j = i + 2;
+                while (j + 2 < t.Count && t[j].IsName && t[j + 1].IsOp(".")) j += 2;
+                return Col(j);
+            }
+            return false;
         }
 
         string Name(List<Tok> parts)

@@ -181,6 +181,20 @@ namespace SqlServerStandIn
             return bits;
         }
 
+        // Names of the datetime columns: text compared with one of them is read as a date (Rewriter).
+        HashSet<string> dates;
+        public HashSet<string> DateColumns()
+        {
+            if (dates != null) return dates;
+            dates = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+            using (var cmd = Conn.CreateCommand())
+            {
+                cmd.CommandText = "SELECT p.name FROM main.sqlite_master m JOIN pragma_table_info(m.name) p WHERE m.type = 'table' AND lower(p.type) IN ('datetime','date','smalldatetime','datetime2','datetimeoffset')";
+                using (var r = cmd.ExecuteReader()) while (r.Read()) dates.Add(r.GetString(0));
+            }
+            return dates;
+        }
+
         public Routine Routine(string name) { lock (cat.R) return cat.R.TryGetValue(name, out var r) ? r : null; }
 
         // ---- transactions ----
@@ -199,7 +213,7 @@ namespace SqlServerStandIn
             {
                 foreach (var part in Lexer.SplitGo(sql))
                 {
-                    SyncCatalog(); bits = null;
+                    SyncCatalog(); bits = dates = null;
                     var stmts = new Parser(Lexer.Lex(part)).ParseAll();
                     Run(new SBlock { L = stmts }, new Frame(), r);
                 }
@@ -209,7 +223,7 @@ namespace SqlServerStandIn
 
         public List<Param> ExecSql(string sql, List<Param> ps, IResults r)
         {
-            SyncCatalog(); bits = null;
+            SyncCatalog(); bits = dates = null;
             var f = new Frame();
             foreach (var p in ps) f.Vars[p.Name] = new Var { V = Values.Norm(p.Value) };
             try { Run(new SBlock { L = new Parser(Lexer.Lex(sql)).ParseAll() }, f, r); }
@@ -221,7 +235,7 @@ namespace SqlServerStandIn
 
         public List<Param> ExecProcRpc(string name, List<Param> ps, IResults r, out int rc)
         {
-            SyncCatalog(); bits = null;
+            SyncCatalog(); bits = dates = null;
             try
             {
                 var args = ps.Select(p => (p.Name, Values.Norm(p.Value), p.Output)).ToList();

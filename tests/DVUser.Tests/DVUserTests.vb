@@ -143,4 +143,125 @@ Public Class DVUserTests
         Assert.Equal("x", SqlServerFixture.Scalar("SELECT PASSWARD FROM EXTERNALUSER WHERE USERID='EU0001'"))
         p.Dispose()
     End Sub
+
+    ' The user dialog as 014's FrmDVnewuser sets it up, with the licence's limits a host gives it.
+    Private Shared Function UserDialog(ByVal mode As Short, ByVal uid As String, ByVal named As Integer) As DVUserControl
+        Dim f As New Form
+        Dim c As New DVUserControl With {.NamedUser = named, .ReadonllyUser = 5}
+        f.Controls.Add(c)
+        c.ConnectionString = SqlServerFixture.ConnectionString
+        c.UserID = uid
+        c.intSaveMode = mode
+        c.ControlUseAt = UseAt.DC
+        f.Show()
+        Return c
+    End Function
+
+    Private Shared Function Save(ByVal c As DVUserControl, ByVal user As String, Optional ByVal confirm As String = "Secret#2026x") As String()
+        Boxes.Find(Of TextEdit)(c, "txtUser").Text = user
+        Boxes.Find(Of TextEdit)(c, "txtPwd").Text = "Secret#2026x"
+        Boxes.Find(Of TextEdit)(c, "txtConPwd").Text = confirm
+        Boxes.Find(Of TextEdit)(c, "txtFullName").Text = "Mia Berg"
+        Boxes.Find(Of TextEdit)(c, "txtEmail").Text = "mia@corp.example"
+        Using b As New Boxes
+            c.PerformSaveClose(SaveClose.Save)
+            Return b.Texts.ToArray
+        End Using
+    End Function
+
+    ' A new user's password is encrypted with the placeholder key, so adding stops there; editing keeps the password.
+    <Fact>
+    Public Sub UserIsEditedAndPutInAGroup()
+        Dim c As DVUserControl = UserDialog(2, "UR0002", 0)
+        Assert.Equal("mia", Boxes.Find(Of TextEdit)(c, "txtUser").Text)
+        Boxes.Find(Of CheckedListBoxControl)(c, "chkGroups").SetItemChecked(0, True)
+        Assert.Empty(Save(c, "mia.berg"))
+        Assert.Equal("Mia Berg", SqlServerFixture.Scalar("SELECT FULLNAME FROM USERMASTER WHERE USERNAME='mia.berg'"))
+        Assert.Equal("GR0001", SqlServerFixture.Scalar("SELECT GROUPID FROM USERGROUP WHERE USERID='UR0002'"))
+    End Sub
+
+    <Fact>
+    Public Sub UserRefusedForTakenNameMismatchOrFullLicence()
+        Dim c As DVUserControl = UserDialog(1, "", 10)
+        Assert.Equal({Boxes.Msg("GU6")}, Save(c, "ADMIN"))
+        Assert.Equal({Boxes.Msg("GU8")}, Save(c, "leo", "Secret#2026y"))
+        c.ParentForm.Dispose()
+        c = UserDialog(1, "", 1)
+        Assert.Equal({Boxes.Msg("GU18")}, Save(c, "leo"))
+        c.ParentForm.Dispose()
+        Assert.Equal(0, SqlServerFixture.Scalar("SELECT COUNT(*) FROM USERMASTER WHERE USERNAME='leo'"))
+    End Sub
+
+    <Fact>
+    Public Sub DirectoryUserIsAddedWithoutAPassword()
+        Dim f As New Form
+        Dim a As New ADUserControl With {.NamedUser = 10}
+        f.Controls.Add(a)
+        a.ConnectionString = SqlServerFixture.ConnectionString
+        a.ControlUseAt = UseAt.DC
+        f.Show()
+        Using b As New Boxes
+            a.PerformSaveClose(SaveClose.Save)
+            ' as the directory picker fills them
+            Boxes.Find(Of TextEdit)(a, "txtUser").Text = "jdoe"
+            Boxes.Find(Of TextEdit)(a, "txtFullName").Text = "John Doe"
+            a.PerformSaveClose(SaveClose.Save)
+            Assert.Equal({Boxes.Msg("GU22")}, b.Texts)
+        End Using
+        Assert.Equal("1", SqlServerFixture.Scalar("SELECT AUTHENTICATION FROM USERMASTER WHERE USERNAME='jdoe'").ToString)
+        Assert.Equal("", SqlServerFixture.Scalar("SELECT PASSWARD FROM USERMASTER WHERE USERNAME='jdoe'"))
+    End Sub
+
+    <Fact>
+    Public Sub GroupIsCreatedWithAMemberAndItsNameKeptUnique()
+        For Each name As String In {"Sales", "SALES"}
+            Dim f As New Form
+            Dim g As New DVGroupUserControl
+            f.Controls.Add(g)
+            g.ConnectionString = SqlServerFixture.ConnectionString
+            g.intsavemode = 1
+            g.strgid = ""
+            g.UserID = "UR0001"
+            g.ControlUseAt = UseAt.DC
+            f.Show()
+            Boxes.Find(Of TextEdit)(g, "txtName").Text = name
+            Dim users As CheckedListBoxControl = Boxes.Find(Of CheckedListBoxControl)(g, "chkUsers")
+            users.SetItemChecked(users.Items.Cast(Of Controls.CheckedListBoxItem).ToList.FindIndex(Function(i) i.Value.ToString = "UR0001"), True)
+            Using b As New Boxes
+                g.PerformSaveClose(SaveClose.Save)
+                Assert.Equal(If(name = "Sales", {}, {Boxes.Msg("GU5")}), b.Texts)
+            End Using
+            f.Dispose()
+        Next
+        Assert.Equal("UR0001", SqlServerFixture.Scalar("SELECT U.USERID FROM USERGROUP U JOIN GROUPMASTER G ON G.GROUPID=U.GROUPID WHERE G.GROUPNAME='Sales'"))
+        Assert.Equal(1, SqlServerFixture.Scalar("SELECT COUNT(*) FROM GROUPMASTER WHERE UPPER(GROUPNAME)='SALES'"))
+    End Sub
+
+    <Fact>
+    Public Sub LoginSettingsAreSavedAndATwoFactorSecretReset()
+        SqlServerFixture.Scalar("UPDATE USERMASTER SET TWOFACODE='S3CRET' WHERE USERID='UR0001'")
+        Dim f As New Form
+        Dim l As New dvLoginAttempts
+        f.Controls.Add(l)
+        l.ControlUseAt = UseAt.DC
+        l.ConnectionString = SqlServerFixture.ConnectionString
+        f.Show()
+        Boxes.Find(Of CheckEdit)(l, "chkLoginAttempts").Checked = True
+        Boxes.Find(Of SpinEdit)(l, "spnAttempts").Value = 5
+        l.TwoFAUseApp = True
+        l.TwoFARemDevice = True
+        l.TwoFARemDev_Days = 30
+        Using b As New Boxes
+            Boxes.Find(Of SimpleButton)(l, "btnSaveLoginAttempts").PerformClick()
+            Boxes.Find(Of SimpleButton)(l, "btnSaveTwoFA").PerformClick()
+            Assert.Equal({Boxes.Msg("A466"), Boxes.Msg("A466")}, b.Texts)
+        End Using
+        Assert.Equal("5", SqlServerFixture.Scalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='LOGINATTEMPTSCOUNT'"))
+        Assert.Equal("TRUE", SqlServerFixture.Scalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='2FA_ENABLE'"))
+        Assert.Equal("30", SqlServerFixture.Scalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='2FA_REMEMBER'"))
+        Boxes.Find(Of LookUpEdit)(l, "lkpUser").EditValue = "UR0001"
+        Boxes.Find(Of SimpleButton)(l, "btnResetUserTwoFA").PerformClick()
+        Assert.IsType(Of DBNull)(SqlServerFixture.Scalar("SELECT TWOFACODE FROM USERMASTER WHERE USERID='UR0001'"))
+        f.Dispose()
+    End Sub
 End Class

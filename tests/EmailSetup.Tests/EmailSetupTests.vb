@@ -1,3 +1,4 @@
+Imports System.Data.SqlClient
 Imports DevExpress.XtraEditors
 Imports EmailSetup.EmailSetup_AlertModule
 
@@ -95,5 +96,26 @@ Public Class EmailSetupTests
         Assert.Equal({Boxes.Msg("EA10"), Boxes.Msg("EA13")}, b.Texts)
         Assert.Equal("admin@corp.example;jane@corp.example;", Mail(n).Key)
         Assert.Contains("Subject: Maintenance", Mail(n).Value)
+    End Sub
+End Class
+
+' Users, and the mail account settings pointed at a receiver on 127.0.0.1.
+Partial Public NotInheritable Class SqlServerFixture
+    Public Shared ReadOnly Smtp As New SmtpReceiver
+
+    Private Sub Seed(ByVal c As SqlConnection)
+        ' The default rows setup adds (the mail settings rows among them), then the test's own.
+        RunScript(c, "DEFAULTEFORMS.sql")
+        For Each u As Object() In {New Object() {"UR0101", "admin", 1, "admin@corp.example"}, New Object() {"UR0102", "jane", 1, "jane@corp.example"},
+                                    New Object() {"UR0103", "left", 0, "left@corp.example"}, New Object() {"UR0104", "nomail", 1, ""}}
+            Exec(c, "INSERT INTO USERMASTER (USERID,USERNAME,DELFLAG,ACTIVE,EMAIL) VALUES (@p0,@p1,'1',@p2,@p3)", u)
+        Next
+        For Each t As String() In {({"SMTPHOST", "127.0.0.1"}), ({"SMTPPORTNO", CStr(Smtp.Port)}), ({"SMTPUSERNAME", "alerts@corp.example"}),
+                                    ({"SMTPDISPLAYNAME", "DMS Alerts"}), ({"SENDEREMAIL", "dms@corp.example"}), ({"SENDERNAME", "DMS"}),
+                                    ({"ENABLEEMAILALERT", "True"})}
+            Exec(c, "UPDATE SERVERSETTINGS SET TAGVAL=@p1 WHERE TAGNAME=@p0", t)
+        Next
+        ' What setup writes (fmrser: Skin); the dialogs read it when they are made.
+        SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\DVSB\Server", "Skin", "Default Style")
     End Sub
 End Class

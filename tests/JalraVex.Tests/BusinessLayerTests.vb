@@ -1,3 +1,4 @@
+Imports System.Data.SqlClient
 Imports JalraVex.MelranexWorkflow
 
 <Collection("db")>
@@ -172,5 +173,24 @@ Public Class BusinessLayerTests
         Assert.Equal("1", r.GetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag5))
         Assert.True(r.WebShowDocumentPreview)
         Assert.Equal("none", r.GetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.ScanSetting, "none"))
+    End Sub
+End Class
+
+' A user and one document; JalraVex pointed at the database.
+Partial Public NotInheritable Class SqlServerFixture
+    Private Sub Seed(ByVal c As SqlConnection)
+        Exec(c, "INSERT INTO USERMASTER (USERID,USERNAME) VALUES ('UR0001','Admin')")
+        Exec(c, "INSERT INTO PROFILE (PROFILEID,PROFILENAME) VALUES ('PF0001','Invoice')")
+        Exec(c, "INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME,FOLDERHEADER,FOLDERDELETEFLAG) VALUES ('FD00000001','Bills','FD00000000','N')")
+        Exec(c, "INSERT INTO CONTAINER (FILEID,FILENAME,FILEDESC,FOLDERID,PROFID,FILEDELETEFLAG,FILEMODIFIEDDATE) VALUES ('FL00000001','report.pdf','March','FD00000001','PF0001','N',GETDATE())")
+        Exec(c, "INSERT INTO FILEPROPERTIES (FILEID,PROPERTYID,PROPERTYVALUE) VALUES ('FL00000001','PR0001','Acme')")
+    End Sub
+
+    Private Sub Started()
+        mainmodule.ConnectionString = ConnectionString
+    End Sub
+
+    Private Sub Stopping()
+        mainmodule.CloseConnection()
     End Sub
 End Class

@@ -1,3 +1,4 @@
+Imports System.Data.SqlClient
 Imports System.Reflection
 Imports DevExpress.XtraNavBar
 Imports Microsoft.Win32
@@ -136,7 +137,7 @@ Public Class OpenVaultTests
         f.Dispose()
     End Sub
 
-    <Fact(Skip:="My Workspace shows the recent file where the favourite folder belongs; open (see the closing note)")>
+    <Fact>
     Public Sub MyWorkspaceListsFavouritesAndRecentFiles()
         Dim f As frmOpenvault = Open("RELATION")
         Nav(f, "MW")
@@ -160,5 +161,33 @@ Public Class OpenVaultTests
         End Using
         Assert.Equal(shortcuts, Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB").GetValue("shortcut"))
         f.Dispose()
+    End Sub
+End Class
+
+' A small vault, and the client's registry values (HKCU Software\Melranex\DVSB) that frmOpenvault reads.
+Partial Public NotInheritable Class SqlServerFixture
+    Private Sub Seed(ByVal c As SqlConnection)
+        ' Bob (UR0002) may list and read the cabinet and the invoices, not the private folder.
+        For Each sql As String In {
+            "INSERT INTO SERVERSETTINGS (TAGNAME,TAGVAL) VALUES ('ROOTNODE','Repository')",
+            "INSERT INTO USERMASTER (USERID,USERNAME) VALUES ('UR0001','admin')",
+            "INSERT INTO USERMASTER (USERID,USERNAME) VALUES ('UR0002','bob')",
+            "INSERT INTO USERGROUP (GROUPID,USERID) VALUES ('GR0001','UR0001')",
+            "INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME,FOLDERHEADER,OWNERID,SECURITYID,ICONID,FOLDERMODIFIEDDATE) VALUES ('FD00000001','Cabinet','0','UR0001','SE00000001',1,GETDATE())",
+            "INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME,FOLDERHEADER,OWNERID,SECURITYID,ICONID,FOLDERMODIFIEDDATE) VALUES ('FD00000002','Invoices','FD00000001','UR0001','SE00000001',1,GETDATE())",
+            "INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME,FOLDERHEADER,OWNERID,SECURITYID,ICONID,FOLDERMODIFIEDDATE) VALUES ('FD00000003','Private','FD00000001','UR0001','SE00000002',1,GETDATE())",
+            "INSERT INTO CONTAINER (FILEID,FILENAME,FILEDESC,FOLDERID,OWNERID,SECURITYID,FILESIZE,FILECREATEDDATE,FILEACCESSEDDATE,FILEMODIFIEDDATE) VALUES ('FL00000001','march.pdf','March','FD00000002','UR0002','SE00000001',4096,GETDATE(),GETDATE(),GETDATE())",
+            "INSERT INTO SECURITYTEMPLATE (SECURITYID,USERID,URIGHTS) VALUES ('SE00000001','UR0002','YYYNNNNNNNNN')",
+            "INSERT INTO MYWORKSPACEDOCS (USERID,FFID,FFNAME,EVENTCODE,EVENTDATE,ORDERNO) VALUES ('UR0002','FD00000002','Invoices',1,GETDATE(),1)",
+            "INSERT INTO SAVESEARCH (SSNO,SSNAME,SPROFILE,SEARCHTEXT,SECURITY,SOWNER,TYPEOFSEARCH,SHOWCRITERIA,PS_CRDTCRITERIA,PS_CRDTVALUE,SFOLDERFILE) VALUES ('SS0002','March files','0','march','0','UR0002','2','Y','>','2020-01-01',0)"}
+            Exec(c, sql)
+        Next
+    End Sub
+
+    Private Sub Started()
+        For Each v As String() In {({"Server", "127.0.0.1"}), ({"SQLInstanceName", "127.0.0.1," & Port}), ({"DBName", "DVSB"}), ({"DBpwd", "x"}),
+                                   ({"shortcut", "DV@MW@RECENT@SEARCH@SAVESEARCH"}), ({"OpenVault", "MelraNex"})}
+            SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", v(0), v(1))
+        Next
     End Sub
 End Class

@@ -1,3 +1,4 @@
+Imports System.Data.SqlClient
 Imports PP = ProfileProperty.ProfileProperty
 
 <Collection("db")>
@@ -98,5 +99,32 @@ Public Class ProfilePropertyTests
         End Using
         Dim copied As DataRow() = p.dsFl_Prof.Tables("PROPERTIES").Select("DOCID='/tmp/b.pdf'")
         Assert.Equal({"INV-0002", ""}, copied.Select(Function(r) r("PROPERTYVALUE").ToString).ToArray)
+    End Sub
+End Class
+
+' Profile Invoice (Number: required, unique, mask INV-0000; Customer) with two files, and the client's registry
+' values (HKCU Software\Melranex\DVSB) that the control reads.
+Partial Public NotInheritable Class SqlServerFixture
+    Private Sub Seed(ByVal c As SqlConnection)
+        For Each sql As String In {
+            "INSERT INTO USERMASTER (USERID,USERNAME,FULLNAME,EMAIL) VALUES ('UR0002','bob','Bob','bob@example.com')",
+            "INSERT INTO MASK (MASKID,MASKNAME,MASKTYPE,EDITMASK,SAMPLE) VALUES ('MK0001','Invoice no','REGEX','^INV-\d{4}$','INV-0000')",
+            "INSERT INTO PROFILE (PROFILEID,PROFILENAME,PROFILEDESC,ISLIVE) VALUES ('PF0002','Invoice','',0)",
+            "INSERT INTO PROPERTIES (PROPERTYID,PROPERTYNAME,DATATYPE,UNIQUEVAL,MASKID) VALUES ('PR0001','Number','Text',1,'MK0001')",
+            "INSERT INTO PROPERTIES (PROPERTYID,PROPERTYNAME,DATATYPE) VALUES ('PR0002','Customer','Text')",
+            "INSERT INTO PROFILEPROPERTIES (PROFILEID,PROPERTYID,REQUIREDFIELD,SEQUENCE) VALUES ('PF0002','PR0001',1,1)",
+            "INSERT INTO PROFILEPROPERTIES (PROFILEID,PROPERTYID,REQUIREDFIELD,SEQUENCE) VALUES ('PF0002','PR0002',0,2)",
+            "INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME,FOLDERHEADER,OWNERID,SECURITYID) VALUES ('FD00000001','Invoices','0','UR0002','SE00000001')",
+            "INSERT INTO CONTAINER (FILEID,FILENAME,FOLDERID,OWNERID,SECURITYID,PROFID) VALUES ('FL00000001','march.pdf','FD00000001','UR0002','SE00000001','PF0002')",
+            "INSERT INTO CONTAINER (FILEID,FILENAME,FOLDERID,OWNERID,SECURITYID,PROFID) VALUES ('FL00000002','april.pdf','FD00000001','UR0002','SE00000001','PF0002')",
+            "INSERT INTO FILEPROPERTIES (FILEID,PROPERTYID,PROPERTYVALUE) VALUES ('FL00000001','PR0001','INV-0001')",
+            "INSERT INTO FILEPROPERTIES (FILEID,PROPERTYID,PROPERTYVALUE) VALUES ('FL00000002','PR0001','INV-0002')"}
+            Exec(c, sql)
+        Next
+    End Sub
+
+    Private Sub Started()
+        SetRegistry(Microsoft.Win32.Registry.CurrentUser, "Software\Melranex\DVSB", "LNCULTURE", "en-US")
+        SetRegistry(Microsoft.Win32.Registry.CurrentUser, "Software\Melranex\DVSB", "version", "test")
     End Sub
 End Class

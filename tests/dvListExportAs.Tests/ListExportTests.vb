@@ -25,26 +25,15 @@ Public Class ListExportTests
         host.Controls.Add(ctl)
         host.Show()
         Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".csv")
-        Dim texts As New List(Of String)
-        ' Answers the save dialog with the file name, then closes the completion message.
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms
-                                   If f.GetType().Name = "MessageBoxForm" Then
-                                       texts.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                                       f.DialogResult = DialogResult.OK
-                                   ElseIf f IsNot host AndAlso f.Visible Then
-                                       Dim name As Control = All(f).OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown)
-                                       name.Text = file
-                                       All(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Save").PerformClick()
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
+        ' Answers Mono's save dialog with the file name, then closes the completion message.
+        Dim b As New Boxes(Sub(f)
+                               All(f).OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                               All(f).OfType(Of Button).First(Function(x) x.Text.Replace("&", "") = "Save").PerformClick()
+                           End Sub)
         CType(GetType(Global.dvListExportAs.dvListExportas).GetProperty("btnCSV", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(ctl), DevExpress.XtraBars.BarItem).PerformClick()
-        t.Stop()
+        b.Dispose()
         host.Close()
-        Assert.Equal({"Export completed successfully."}, texts.ToArray)
+        Assert.Equal({Boxes.Res("M2")}, b.Texts)
         Assert.Equal({"User,Logins", "anna,3", """ben, jr"",5"}, IO.File.ReadAllLines(file))
         IO.File.Delete(file)
     End Sub

@@ -1,3 +1,4 @@
+Imports System.Data.SqlClient
 Imports DevExpress.XtraGrid
 Imports WF = dvWFHistory.dvWFHistory
 
@@ -19,18 +20,18 @@ Public Class WFHistoryTests
     End Function
 
     Private Shared Function Grid(ByVal f As Form) As DataTable
-        Return CType(Dialogs.Find(Of GridControl)(f, "gdEvents").DataSource, DataTable)
+        Return CType(Boxes.Find(Of GridControl)(f, "gdEvents").DataSource, DataTable)
     End Function
 
     <Fact>
     Public Sub WorkflowTabListsTheAuditLogAndItsDetails()
         Dim rows As DataTable = Nothing, runs As DataTable = Nothing
-        Using d As New Dialogs
+        Using d As New Boxes(DialogResult.Yes)
             d.On(Of Global.dvWFHistory.frmWFAuditLog)(
                 Sub(f)
-                    Dialogs.Find(Of Button)(f, "cmdView").PerformClick()
+                    Boxes.Find(Of Button)(f, "cmdView").PerformClick()
                     rows = Grid(f)
-                    Dialogs.Find(Of Button)(f, "btnShowMore").PerformClick()
+                    Boxes.Find(Of Button)(f, "btnShowMore").PerformClick()
                     f.Close()
                 End Sub)
             d.On(Of Global.dvWFHistory.frmMoreAuditLogDetails)(
@@ -50,27 +51,27 @@ Public Class WFHistoryTests
 
     <Fact>
     Public Sub PrintBeforeViewSaysThereIsNothingToPrint()
-        Using d As New Dialogs
+        Using d As New Boxes(DialogResult.Yes)
             d.On(Of Global.dvWFHistory.frmWFAuditLog)(
                 Sub(f)
-                    Dialogs.Find(Of Button)(f, "cmdPrint").PerformClick()
+                    Boxes.Find(Of Button)(f, "cmdPrint").PerformClick()
                     f.Close()
                 End Sub)
             Host(WF.HistoryFor.None).btnShowHistory.PerformClick()
-            Assert.Equal({Dialogs.Res("A102")}, d.Texts)
+            Assert.Equal({Boxes.Res("A102")}, d.Texts)
         End Using
     End Sub
 
     <Fact>
     Public Sub SignatureLogListsTheSignaturesOfTheChosenUsers()
         Dim users As String() = Nothing, rows As DataTable = Nothing
-        Using d As New Dialogs
+        Using d As New Boxes(DialogResult.Yes)
             d.On(Of Global.dvWFHistory.frmSingatureLog)(
                 Sub(f)
-                    Dim chkUser = Dialogs.Find(Of DevExpress.XtraEditors.CheckedComboBoxEdit)(f, "chkUser")
+                    Dim chkUser = Boxes.Find(Of DevExpress.XtraEditors.CheckedComboBoxEdit)(f, "chkUser")
                     users = chkUser.Properties.Items.Cast(Of Object).Select(Function(i) i.ToString).ToArray
                     chkUser.Properties.Items(Array.IndexOf(users, "bob")).CheckState = CheckState.Checked
-                    Dialogs.Find(Of Button)(f, "cmdView").PerformClick()
+                    Boxes.Find(Of Button)(f, "cmdView").PerformClick()
                     rows = Grid(f)
                     f.Close()
                 End Sub)
@@ -84,17 +85,17 @@ Public Class WFHistoryTests
     <Fact>
     Public Sub SignatureLogRefusesAReversedDateRange()
         Dim rows As Object = 0
-        Using d As New Dialogs
+        Using d As New Boxes(DialogResult.Yes)
             d.On(Of Global.dvWFHistory.frmSingatureLog)(
                 Sub(f)
-                    Dialogs.Find(Of DevExpress.XtraEditors.CheckEdit)(f, "chkFrom").Checked = True
-                    Dialogs.Find(Of DevExpress.XtraEditors.DateEdit)(f, "dtpTrailFrom").DateTime = Date.Today.AddDays(1)
-                    Dialogs.Find(Of Button)(f, "cmdView").PerformClick()
-                    rows = Dialogs.Find(Of GridControl)(f, "gdEvents").DataSource
+                    Boxes.Find(Of DevExpress.XtraEditors.CheckEdit)(f, "chkFrom").Checked = True
+                    Boxes.Find(Of DevExpress.XtraEditors.DateEdit)(f, "dtpTrailFrom").DateTime = Date.Today.AddDays(1)
+                    Boxes.Find(Of Button)(f, "cmdView").PerformClick()
+                    rows = Boxes.Find(Of GridControl)(f, "gdEvents").DataSource
                     f.Close()
                 End Sub)
             Host(WF.HistoryFor.User).btnShowHistory.PerformClick()
-            Assert.Equal({Dialogs.Res("M1")}, d.Texts)
+            Assert.Equal({Boxes.Res("M1")}, d.Texts)
         End Using
         Assert.Null(rows)
     End Sub
@@ -103,14 +104,38 @@ Public Class WFHistoryTests
     <Fact>
     Public Sub PurgeDeletesTheSignatureLogBeforeTheChosenDay()
         Host(WF.HistoryFor.User)
-        SqlServerFixture.Scalar("INSERT INTO SIGNATURE_LOG (FILEID,USERID,SIGN_TIME,REASON) VALUES ('FL00000009','UR0002','2001-01-01 15:00','old'),('FL00000009','UR0002','2001-01-02 08:00','kept')")
-        Using d As New Dialogs, f As New Global.dvWFHistory.frmPurgeAudit
+        SqlServerFixture.Scalar("INSERT INTO SIGNATURE_LOG (FILEID,USERID,SIGN_TIME,REASON) VALUES ('FL00000009','UR0009','2001-01-01 15:00','old'),('FL00000009','UR0009','2001-01-02 08:00','kept')")
+        Using d As New Boxes(DialogResult.Yes), f As New Global.dvWFHistory.frmPurgeAudit
             f.Show()
-            Dialogs.Find(Of DevExpress.XtraEditors.DateEdit)(f, "dtpPurgeDate").DateTime = #1/2/2001#
-            Dialogs.Find(Of Button)(f, "cmdPurge").PerformClick()
+            Boxes.Find(Of DevExpress.XtraEditors.DateEdit)(f, "dtpPurgeDate").DateTime = #1/2/2001#
+            Boxes.Find(Of Button)(f, "cmdPurge").PerformClick()
             Assert.Equal(2, d.Texts.Count)
         End Using
         Assert.Equal("kept", SqlServerFixture.Scalar("SELECT REASON FROM SIGNATURE_LOG WHERE FILEID='FL00000009'"))
         Assert.Equal(1, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM SIGNATURE_LOG WHERE FILEID='FL00000009'")))
+    End Sub
+End Class
+
+' Two users, a signed file and one logged workflow run.
+Partial Public NotInheritable Class SqlServerFixture
+    Private Sub Seed(ByVal c As SqlConnection)
+        For Each sql As String In {
+            "INSERT INTO USERMASTER (USERID,USERNAME) VALUES ('UR0001','Admin'),('UR0002','bob')",
+            "INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME,FOLDERHEADER,FOLDERDELETEFLAG) VALUES ('FD00000001','Bills','0','N')",
+            "INSERT INTO CONTAINER (FILEID,FILENAME,FOLDERID,FILEDELETEFLAG) VALUES ('FL00000001','report.pdf','FD00000001','N')",
+            "INSERT INTO SIGNATURE_LOG (FILEID,USERID,SIGN_TIME,CERTIFY,REASON,CRID) VALUES ('FL00000001','UR0002','2026-06-10 10:00',-1,'ok','CR0001'),('FL00000001','UR0001','2026-06-11 10:00',0,'final','CR0002')",
+            "INSERT INTO WFINSTANCEMASTER_LOG (INSTANCEID,WFNAME,DOCIDS,DOCNAMES,TRIGGERTYPE,TRIGGEREDBY,INITIATEDATE) VALUES (1,'Invoice approval','FL00000001',N'report.pdf♠b.pdf',1,'bob','2026-03-01 09:00')",
+            "INSERT INTO WFINSTANCEDDETAILS_LOG (PROCESSID,INSTANCEID,STEPNAME,PARTICIPANTLIST,ASSIGNEDDATE,DAYSTAKEN) VALUES (1,1,'Review','bob','2026-03-01 09:00',1),(2,1,'Pay','Admin','2026-03-02 09:00',0)",
+            "INSERT INTO WFUSERACTIONS_LOG (USERACTIONID,PROCESSID,TRANSITIONNAME,ACTIONBY,ACTIONDATE,COMMENTS) VALUES (1,1,'Approve','bob','2026-03-02 09:00','fine')"}
+            Exec(c, sql)
+        Next
+    End Sub
+
+    Private Sub Started()
+        JalraVex.mainmodule.ConnectionString = ConnectionString
+    End Sub
+
+    Private Sub Stopping()
+        JalraVex.mainmodule.CloseConnection()
     End Sub
 End Class

@@ -1,3 +1,4 @@
+Imports System.Data.SqlClient
 Imports System.Reflection
 Imports dvWFTransitionActions
 Imports JalraVex.MelranexWorkflow
@@ -66,5 +67,13 @@ Public Class TransitionActionsTests
         Assert.Equal(deleted, Value(ctl, AT.CopyFile))
         Assert.Equal("FD00000009♠Sub", Value(ctl, AT.CopyFile, "TOVALUE1"))
         Assert.Equal("Finance\Invoices;" & deleted, Value(ctl, AT.SetRelation))
+    End Sub
+End Class
+
+' The administrator and the everyone group.
+Partial Public NotInheritable Class SqlServerFixture
+    Private Sub Seed(ByVal c As SqlConnection)
+        Exec(c, "INSERT INTO USERMASTER (USERID,USERNAME) VALUES ('UR0001','admin')")
+        Exec(c, "INSERT INTO GROUPMASTER (GROUPID,GROUPNAME) VALUES ('GR0000','Everyone')")
     End Sub
 End Class

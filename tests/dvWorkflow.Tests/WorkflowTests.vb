@@ -1,3 +1,4 @@
+Imports System.Data.SqlClient
 Imports System.Reflection
 Imports dvWorkflow
 Imports JalraVex.MelranexWorkflow
@@ -95,5 +96,13 @@ Public Class WorkflowTests
             Assert.Equal(0, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM WFMASTER WHERE WFNAME = 'Old process'")))
             Assert.Equal(0, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM WFSTEPS WHERE WFID NOT IN (SELECT WFID FROM WFMASTER)")))
         End Using
+    End Sub
+End Class
+
+' The administrator and the everyone group.
+Partial Public NotInheritable Class SqlServerFixture
+    Private Sub Seed(ByVal c As SqlConnection)
+        Exec(c, "INSERT INTO USERMASTER (USERID,USERNAME) VALUES ('UR0001','admin')")
+        Exec(c, "INSERT INTO GROUPMASTER (GROUPID,GROUPNAME) VALUES ('GR0000','Everyone')")
     End Sub
 End Class

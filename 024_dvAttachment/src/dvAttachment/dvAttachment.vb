@@ -45,6 +45,7 @@ Public Class dvAttachment
     Public Enum UseAt
         Client
         Server
+        [PROPERTY]
     End Enum
 
     Private _AddLinkCaption As String = My.Resources.LinkCaption

@@ -290,11 +290,22 @@ Public Class EmailJobConfig
             sqlValues.Add(EmailBody)
             sqlFields.Add("ATTACHFILENAMEPATH")
 
-            sqlValues.Add(AttachmentFileNamePath)
+            ' A list is no parameter value: the ids go in comma-separated, as FOLDERLIST does.
+            sqlValues.Add(String.Join(",", AttachmentFileNamePath))
 
+            ' The rest of what GetDetails reads back (the wizard sets these before it saves).
+            For Each f As KeyValuePair(Of String, Object) In New Dictionary(Of String, Object) From {
+                {"LASTRUNDATE", If(String.IsNullOrEmpty(Lastrundate), DBNull.Value, CObj(Lastrundate))}, {"ADDCRITERIA", Addcriteria},
+                {"ADDINDEXNAME", Addindexname}, {"ADDISNOTIS", Addisnotis}, {"ADDVALUE", Addvalue}, {"ADDEXTRACRITERIA", AddExtracriteria},
+                {"ADDEXTRAINDEXNAME", AddExtraindexname}, {"ADDEXTRAISNOTIS", AddExtraisnotis}, {"ADDEXTRAVALUE", AddExtravalue},
+                {"QUALIFYEXACT", QualifyExact}, {"RUNJOB", Runjob}, {"WEEKDAY", Weekday}, {"MONTHDAY", Monthday}, {"USERNAME", JobOwner},
+                {"USERGROUPIDS", UserGroupIDs}, {"ISCONSOLIDATEEMAIL", IsConsolidatedEmail}}
+                sqlFields.Add(f.Key)
+                sqlValues.Add(If(f.Value, DBNull.Value))
+            Next
 
-            'Update or add the record
-            objDB.storeProcedureNonQuery("UPDATE_EMAILJOBTEMPLATECONFIG", sqlFields, sqlValues)
+            'Update or add the record; the procedure returns the job's id (new on ADD)
+            JobId = objDB.storeProcedureScalar("UPDATE_EMAILJOBTEMPLATECONFIG", sqlFields, sqlValues)
 
         Catch ex As Exception
             WriteLogServer(ex.ToString())
@@ -377,6 +388,9 @@ Public Class EmailJobConfig
             AddExtravalue = dt.Tables(0).Rows(0).Item("ADDEXTRAVALUE")
             UserGroupIDs = dt.Tables(0).Rows(0).Item("USERGROUPIDS")
             IsConsolidatedEmail = dt.Tables(0).Rows(0).Item("ISCONSOLIDATEEMAIL")
+            Lastrundate = dt.Tables(0).Rows(0).Item("LASTRUNDATE").ToString
+            Username = dt.Tables(0).Rows(0).Item("USERNAME").ToString
+            listId = New List(Of String)
 
             FromEmail = dt.Tables(1).Rows(0).Item("FROMEMAIL")
             FromName = dt.Tables(1).Rows(0).Item("FROMNAME")
@@ -389,6 +403,7 @@ Public Class EmailJobConfig
             ' "DYNAMICFILEFOLDERID".
             For i As Integer = 0 To dt.Tables(2).Rows.Count - 1
                 AttachmentFileNamePath.Add(dt.Tables(2).Rows(i).Item("ATTACHMENTID").ToString)
+                listId.Add(dt.Tables(2).Rows(i).Item("ATTACHMENTID").ToString)
             Next
             EmailBody = dt.Tables(1).Rows(0).Item("EMAILBODY")
 
@@ -1472,6 +1487,14 @@ Public Class EmailJobConfig
         Finally
         End Try
     End Function
+
+    ''' <summary>
+    ''' Read and set by the job wizard (034): the last run as stored, the attachment ids GetDetails
+    ''' read (index for index with AttachmentFileNamePath) and the owner SaveJob stores as USERNAME.
+    ''' </summary>
+    Public Property Lastrundate As String
+    Public Property listId As List(Of String)
+    Public Property JobOwner As String
 
     Public Property IsConsolidatedEmail As Boolean Implements IEmailJobConfig.IsConsolidatedEmail
 

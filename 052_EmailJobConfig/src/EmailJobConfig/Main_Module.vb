@@ -9,7 +9,9 @@ Imports DBOperation.clsSQLDBOperation
 Imports System.IO
 Imports System.Collections.Generic
 Imports System.Windows.Forms
-Imports EmailJobConfig.EmailJobConfig.EmailJobConfig
+' The job class is built in the wizard's library (034), which this program references.
+Imports obveFen
+Imports TriggerType = obveFen.EmailJobConfig.EmailJobConfig.TriggerType
 Namespace EmailJobConfig
 ''' <summary>
 ''' Entry module for one scheduled run of one job. It catches up on slots missed since the last run,
@@ -26,7 +28,7 @@ Public Module Main_Module
     ''' There is one job configuration per process. GetDetails fills it, and every later step reads
     ''' from it.
     ''' </summary>
-    Private emailjobconfig As New EmailJobConfig
+    Private emailjobconfig As New obveFen.EmailJobConfig.EmailJobConfig
 
     Public Enum EmailFileOpenMode
         ADD = 0
@@ -46,6 +48,8 @@ Public Module Main_Module
             DVSa = DecryptString(DVSa, "", False)
             connectionString = GetSQLConnectionStringBuilder(sqlInstanceName, "DVSBSA", DVSa, DBName, "True", "True", Nothing, Nothing, Nothing)
             objDB = New clsSQLDBOperation(connectionString)
+            ' The job class reads the library's connection and download folder.
+            obveFen.MainModule.objDB = objDB
 
         Catch ex As Exception
             WriteLogServer("New: " & ex.ToString())
@@ -76,6 +80,7 @@ Public Module Main_Module
             ' GetTempPath already ends with a separator, so this names the same folder that was
             ' created above.
             strDownloadAttachmentPath = Path.GetTempPath() & "Melranex\Attachments"
+            obveFen.MainModule.strDownloadAttachmentPath = strDownloadAttachmentPath
 
             emailjobconfig.GetDetails(Integer.Parse(jobid))
             Dim ProfileId As String = emailjobconfig.ProfileId.ToString()

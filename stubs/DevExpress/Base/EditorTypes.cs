@@ -115,6 +115,7 @@ namespace DevExpress.XtraEditors.Controls
         public void AddRange(EditorButton[] buttons) { foreach (var b in buttons) Add(b); }
         public EditorButton Add(ButtonPredefines kind) { var b = new EditorButton(kind); Add(b); return b; }
         protected override void InsertItem(int index, EditorButton item) { Touched = true; item.Collection = this; base.InsertItem(index, item); Changed?.Invoke(this, EventArgs.Empty); }
+        public new void RemoveAt(int index) { if (!Touched) Defaults?.Invoke(); base.RemoveAt(index); }
         protected override void RemoveItem(int index) { if (!Touched) Defaults?.Invoke(); Touched = true; base.RemoveItem(index); Changed?.Invoke(this, EventArgs.Empty); }
         protected override void ClearItems() { Touched = true; base.ClearItems(); Changed?.Invoke(this, EventArgs.Empty); }
         protected override void SetItem(int index, EditorButton item) { Touched = true; item.Collection = this; base.SetItem(index, item); Changed?.Invoke(this, EventArgs.Empty); }

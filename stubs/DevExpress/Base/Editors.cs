@@ -967,6 +967,8 @@ namespace DevExpress.XtraEditors
             box.DoubleClick += (s, e) => { var t = TokenAtCaret(); if (t != null) Properties.RaiseTokenDoubleClick(this, new TokenEditTokenClickEventArgs(t.Description, t.Value)); };
         }
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemTokenEdit();
+        // Content visibility lets VB code name its events as "Handles tkedit.Properties.TokenClick".
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemTokenEdit Properties => (RepositoryItemTokenEdit)base.Properties;
         protected override void OnBoxTextChanged() { }
         protected override bool ShowRawWhileFocused => false;

@@ -135,7 +135,7 @@ namespace DevExpress.XtraTreeList
         public TreeListNode AppendNode(object nodeData, TreeListNode parentNode) => AppendNode(nodeData, parentNode, null);
         public TreeListNode AppendNode(object nodeData, TreeListNode parentNode, object tag)
         {
-            var n = new TreeListNode(this, ++nextId) { Tag = tag };
+            var n = new TreeListNode(this, nextId++) { Tag = tag };
             if (nodeData is object[] arr) for (int i = 0; i < arr.Length; i++) n.values[i] = arr[i];
             else if (nodeData is DataRow dr) for (int i = 0; i < Columns.Count; i++) { var f = Columns[i].FieldName; if (dr.Table.Columns.Contains(f)) n.values[i] = dr[f]; }
             (parentNode?.Nodes ?? Nodes).AddNode(n);
@@ -193,7 +193,7 @@ namespace DevExpress.XtraTreeList
             {
                 foreach (var row in list)
                 {
-                    var n = new TreeListNode(this, ++nextId) { Row = row };
+                    var n = new TreeListNode(this, nextId++) { Row = row };
                     for (int i = 0; i < Columns.Count; i++) { var p = props.Find(Columns[i].FieldName, true); if (p != null) n.values[i] = p.GetValue(row); }
                     foreach (PropertyDescriptor p in props) n.extra[p.Name] = p.GetValue(row);
                     object key = kp?.GetValue(row), parent = pp?.GetValue(row);
@@ -405,7 +405,7 @@ namespace DevExpress.XtraTreeList.Nodes
             tree.FocusFirst();
         }
         public TreeListNode Add(object nodeData) => tree.AppendNode(nodeData, owner);
-        public void Remove(TreeListNode n) { if (!items.Remove(n)) return; tree.Unregister(n); n.TN.Remove(); }
+        public void Remove(TreeListNode n) { if (!items.Remove(n)) return; tree.Unregister(n); for (var s = tree.SelectedNode; s != null; s = s.Parent) if (s == n.TN) { tree.SelectedNode = null; break; } n.TN.Remove(); }
         public void RemoveAt(int i) => Remove(items[i]);
         public void Clear() { foreach (var n in items.ToList()) Remove(n); TNs.Clear(); }
         public int IndexOf(TreeListNode n) => items.IndexOf(n);

@@ -272,6 +272,8 @@ namespace DevExpress.XtraGrid.Views.Base
             finally { GridControl.Binding = false; }
             lastFocused = GridControl.InvalidRowHandle; CheckFocus();
             RaiseDataSourceChanged();
+            // the view info of the rows on screen is worked out now, which asks for each cell's editor
+            if (l != null) for (int h = 0; h < Math.Min(l.Count, 50); h++) foreach (GridColumn c in Columns) if (c.Visible) EditorFor(h, c, false);
         }
         internal virtual void ApplyOptions(DataGridView d) { }
         internal void ColumnsChanged() { if (!populating && GridControl != null && GridControl.MainViewCore == this && list != null && !GridControl.Binding) Bind(list, false); }
