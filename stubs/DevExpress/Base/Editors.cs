@@ -627,6 +627,9 @@ namespace DevExpress.XtraEditors
         protected override DevExpress.XtraEditors.ViewInfo.BaseEditViewInfo CreateViewInfo() => new DevExpress.XtraEditors.ViewInfo.MemoEditViewInfo(this) { EditValue = EditValue };
         public bool UseOptimizedRendering { get; set; }
         public string[] Lines { get => box.Lines; set => EditValue = string.Join(Environment.NewLine, value); }
+        // Mono leaves the docked multi-line box one line high until a layout runs
+        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); PerformLayout(); }
+        protected override void OnVisibleChanged(EventArgs e) { base.OnVisibleChanged(e); PerformLayout(); }
     }
 
 
