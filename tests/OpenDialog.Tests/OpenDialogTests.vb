@@ -85,14 +85,20 @@ Public Class OpenDialogTests
     End Sub
 
     ' Shows the dialog; once it is up, runs each step on a timer tick while a second timer answers message boxes.
+    ' Steps wait for Shown (Mono's shown_raised): Mono makes the form Visible before Load, and Load may pump ticks
+    ' (GalbeRio.CreateZeroKBFile's DoEvents on a clean profile). A failing step closes the dialog and is rethrown.
     Private Function Show(dlg As clsOpenDialog, ParamArray steps As Action(Of Form)()) As ArrayList
-        Dim n = 0
+        Dim n = 0, err As Exception = Nothing
         Dim t As New Timer With {.Interval = 100}, b As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
                                Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Name = "frmImport" AndAlso x.Visible)
-                               If f Is Nothing OrElse n >= steps.Length Then Return
+                               If f Is Nothing OrElse n >= steps.Length OrElse Not CBool(GetType(Form).GetField("shown_raised", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)) Then Return
                                n += 1
-                               steps(n - 1)(f)
+                               Try
+                                   steps(n - 1)(f)
+                               Catch ex As Exception
+                                   err = ex : f.Close()
+                               End Try
                            End Sub
         AddHandler b.Tick, Sub()
                                For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType().Name = "MessageBoxForm").ToArray
@@ -103,6 +109,7 @@ Public Class OpenDialogTests
         t.Start() : b.Start()
         Show = dlg.showOpenDialog("")
         t.Stop() : b.Stop()
+        If err IsNot Nothing Then Throw err
     End Function
 
     ' Selects the named list item and raises the list's click or double-click as the mouse does.
