@@ -137,6 +137,7 @@ namespace SqlServerStandIn
             "sys_master_files AS SELECT key + 1 AS database_id, value COLLATE NOCASE AS name, 'ROWS' AS type_desc, tsql_dbfile(value) AS physical_name FROM json_each(tsql_dblist())",
             "sys_sysprocesses AS SELECT 51 AS spid, 1 AS dbid, 'sa' AS loginame, 'localhost' AS hostname, '' AS program_name, 'runnable' AS status WHERE 0",
             "sysprocesses AS SELECT * FROM sys_sysprocesses",
+            "sys_fulltext_document_types AS SELECT '.txt' AS document_type, NULL AS class_id, '' AS path, '' AS version, 'SQL Server stand-in (plain text)' AS manufacturer",
             "sys_servers AS SELECT 'STANDIN' AS name, 0 AS server_id, 'SQL Server' AS product",
             "sys_server_principals AS SELECT 'sa' AS name, 1 AS principal_id, 'S' AS type WHERE 0",
         };

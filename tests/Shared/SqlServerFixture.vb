@@ -165,9 +165,18 @@ Friend NotInheritable Class Boxes
             End If
             Dim h As Action(Of Form) = Nothing
             If Not handlers.TryGetValue(f.GetType(), h) AndAlso f.Modal Then h = onDialog
+            ' Mono shows a form while its Load still runs (and may pump DoEvents): wait until Shown.
+            If h IsNot Nothing AndAlso Not CBool(GetType(Form).GetField("shown_raised", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)) Then Continue For
             If h IsNot Nothing AndAlso seen.Add(f) Then
-                ' Posted, so the tick ends first: the handler may open another modal dialog.
-                f.BeginInvoke(h, f)
+                ' Posted, so the tick ends first: the handler may open another modal dialog. A handler that fails closes it.
+                f.BeginInvoke(New Action(Sub()
+                                             Try
+                                                 h(f)
+                                             Catch
+                                                 f.Close()
+                                                 Throw
+                                             End Try
+                                         End Sub))
                 Exit For
             End If
         Next
