@@ -32,6 +32,10 @@ using (var c = new SqlConnection(cs.ConnectionString))
         RunScript(c, Regex.Replace(Regex.Replace(Read("DVSBPROC.sql"), @"\bDVSB\b", db), "<<SampleXXXDatabase>>", "General"));
         RunScript(c, Regex.Replace(Read("DEFAULTEFORMS.sql"), @"\bDVSB\b", db));
         RunScript(c, Read("CREATEMELRANEXLOGIN.sql").Replace("DVSBSA_8uSr@CLd8", pwd.Replace("'", "''")));
+        // Setup's last step stores the admin's password as EncryptString gives it; with the placeholder key that is empty.
+        var admin = new SqlCommand("USE [" + db.Replace("]", "]]") + "]; UPDATE USERMASTER SET PASSWARD=@p WHERE USERID='UR0001'", c);
+        admin.Parameters.AddWithValue("@p", "");
+        admin.ExecuteNonQuery();
         System.Console.WriteLine("database " + db + " created");
     }
 }
@@ -50,4 +54,7 @@ key.SetValue("DocsLocation", docs);
 key.SetValue("InstallDBbyUs", "True");
 key.SetValue("FileStreamExist", "True");
 key.Close();
+// The log folders the installer makes (the programs write DVServer_Log.log and DVClient_Log.log there).
+foreach (var f in new[] { System.Environment.SpecialFolder.CommonApplicationData, System.Environment.SpecialFolder.ApplicationData })
+    try { System.IO.Directory.CreateDirectory(System.IO.Path.Combine(System.Environment.GetFolderPath(f), "Melranex")); } catch (System.Exception) { }
 System.Console.WriteLine("registry set: SQLInstanceName=" + instance + " DBName=" + db);
