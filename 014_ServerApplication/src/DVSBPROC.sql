@@ -1941,3 +1941,41 @@ BEGIN
     INSERT INTO EMAILJOBATTACHMENTS (JOBID, ATTACHMENTID, ATTACHMENTNAMEPATH) VALUES (@JOBID, @ATTACHMENTID, @ATTACHMENTNAMEPATH)
 END
 GO
+
+-- ==== 014 ServerApplication: OCR summary ====
+
+-- The OCR tab and frmOCRSummary. CONTAINER.OCR_FLAG holds the OCR enum of 009/042: 0 scan not to OCR, 1 scan to OCR,
+-- 2 import not to OCR, 3 import to OCR, 4 text based, 5 re-OCR, 6 failure, 7 OCRed, 10 processing, 12 not-marked
+-- import marked for OCR. The scan station and import give 0 and 2 to files of any type, but only PDFs can be OCRed,
+-- so those two count PDFs only. TYPE 5: NAME/CNT rows in the order Display_OCR adds them up (the first of each label
+-- sets it). TYPE 1 OCRed, 2 pending (8: the same without imports, when PDF imports are not OCRed), 3 failed or stuck
+-- in processing, 4 not marked (6: with the imports to OCR, when PDF imports are not OCRed), 7 text based: FILEID,
+-- NAME, SIZE, LOCATION, and for 4 and 6 FILEFROM ('SCAN'/'IMPORT', the form's filter).
+CREATE PROCEDURE FILLOCRSUMMARY @TYPE INT
+AS
+BEGIN
+    SET NOCOUNT ON
+    IF @TYPE = 5
+        SELECT N.NAME, COUNT(C.FILEID) AS CNT
+        FROM (SELECT 1 AS SEQ, 'OCRED' AS NAME, 7 AS FLAG UNION ALL SELECT 2, 'DONOTOCRSCAN', 0
+            UNION ALL SELECT 3, 'IMPORTOCR', 3 UNION ALL SELECT 4, 'REOCR', 5 UNION ALL SELECT 4, 'REOCR', 12
+            UNION ALL SELECT 5, 'SCANOCR', 1 UNION ALL SELECT 6, 'FAILURE', 6 UNION ALL SELECT 7, 'PROCESSING', 10
+            UNION ALL SELECT 8, 'DONOTOCRIMPORT', 2 UNION ALL SELECT 9, 'TEXTBASED', 4) N
+        LEFT JOIN CONTAINER C ON C.OCR_FLAG = N.FLAG AND C.FILEDELETEFLAG <> 'Y'
+            AND (N.FLAG NOT IN (0, 2) OR UPPER(C.FILENAME) LIKE '%.PDF')
+        GROUP BY N.SEQ, N.NAME
+        ORDER BY N.SEQ
+    ELSE IF @TYPE IN (4, 6)
+        SELECT FILEID, FILENAME AS NAME, FILESIZE AS SIZE, DBO.NAMEPATH(FILEID, 'N') AS LOCATION,
+            CASE WHEN OCR_FLAG = 0 THEN 'SCAN' ELSE 'IMPORT' END AS FILEFROM
+        FROM CONTAINER
+        WHERE FILEDELETEFLAG <> 'Y' AND (OCR_FLAG IN (0, 2) AND UPPER(FILENAME) LIKE '%.PDF' OR @TYPE = 6 AND OCR_FLAG = 3)
+        ORDER BY FILENAME
+    ELSE
+        SELECT FILEID, FILENAME AS NAME, FILESIZE AS SIZE, DBO.NAMEPATH(FILEID, 'N') AS LOCATION
+        FROM CONTAINER
+        WHERE FILEDELETEFLAG <> 'Y' AND (@TYPE = 1 AND OCR_FLAG = 7 OR @TYPE IN (2, 8) AND OCR_FLAG IN (1, 5, 12)
+            OR @TYPE = 2 AND OCR_FLAG = 3 OR @TYPE = 3 AND OCR_FLAG IN (6, 10) OR @TYPE = 7 AND OCR_FLAG = 4)
+        ORDER BY FILENAME
+END
+GO
