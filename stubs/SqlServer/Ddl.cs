@@ -1,5 +1,6 @@
 // Stand-in for SQL Server: statements other than SELECT (CREATE/ALTER/DROP TABLE, INDEX, DATABASE; INSERT, UPDATE,
-// DELETE, TRUNCATE) rewritten for SQLite; server-level statements are accepted and do nothing.
+// DELETE, TRUNCATE) rewritten for SQLite; BACKUP and RESTORE in Backup.cs; other server-level statements are accepted
+// and do nothing.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -93,6 +94,7 @@ namespace SqlServerStandIn
                         }
                     }
                 case "MERGE": throw new SqlError(50000, "MERGE is not supported by the stand-in.");
+                case "BACKUP": case "RESTORE": BackupRestore.Run(s, f, t); return null;
                 default: return null; // GRANT, DENY, REVOKE, RECONFIGURE, CHECKPOINT, DBCC, ...
             }
         }

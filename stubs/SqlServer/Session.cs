@@ -50,6 +50,21 @@ namespace SqlServerStandIn
             }
         }
         public static void Drop(string db) { lock (all) all.Remove(db); }
+        // After a restore: the routines the new file holds, for the sessions already open on it.
+        public static void Reload(string db, SqliteConnection c)
+        {
+            Catalog cat; lock (all) if (!all.TryGetValue(db, out cat)) return;
+            lock (cat.R)
+            {
+                cat.R.Clear();
+                using (var cmd = c.CreateCommand())
+                {
+                    cmd.CommandText = "SELECT def FROM __tsql_objects";
+                    using (var r = cmd.ExecuteReader()) while (r.Read()) { var rt = Session.ParseRoutine(r.GetString(0)); cat.R[rt.Name] = rt; }
+                }
+                cat.Version++;
+            }
+        }
     }
 
     public class Session
