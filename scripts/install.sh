@@ -1,7 +1,8 @@
 #!/usr/bin/env bash
 # Installs what the suite needs to build, run and test on Debian (the README's install command).
+# mono-4.0-service hosts the Windows services; python3-aiosmtpd and dovecot-imapd are the mail servers (scripts/mailservers.sh).
 set -e
-pkgs="mono-complete libgdiplus xvfb xauth mono-xsp4 openssl"
+pkgs="mono-complete libgdiplus xvfb xauth mono-xsp4 openssl mono-4.0-service python3-aiosmtpd dovecot-imapd"
 missing=""
 for p in $pkgs; do dpkg -s "$p" >/dev/null 2>&1 || missing="$missing $p"; done
 if [ -n "$missing" ]; then
