@@ -805,7 +805,7 @@ Public Class EmailAlert
             Return Success
 
         Catch ex As Exception
-            WriteLogError(LogLocation.DvServer, ex)
+            WriteLogError(LogLocation.Server, ex)
             Return False
         End Try
     End Function
@@ -960,7 +960,7 @@ Public Class EmailAlert
 
             Return True
         Catch ex As Exception
-            WriteLogError(LogLocation.DvServer, ex)
+            WriteLogError(LogLocation.Server, ex)
             Return False
         Finally
             dsFileContents.Dispose()
@@ -1004,7 +1004,7 @@ Public Class EmailAlert
 
             Return strAbsolutePath
         Catch ex As Exception
-            WriteLogError(LogLocation.DvServer, ex)
+            WriteLogError(LogLocation.Server, ex)
             Return "FALSE>FALSE"
         Finally
             ' This runs on both success and failure.

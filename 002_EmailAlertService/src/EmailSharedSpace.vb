@@ -37,7 +37,7 @@ Public Class EmailSharedSpace
                 objSharedSpace.EXPIRYDATE = Date.Now
                 ' An exception here ends the loop. The remaining spaces are still expired, so the
                 ' next run, 12 hours later, selects them again.
-                objSharedSpace.SaveSharedSpace(JalraVex.SharedSpaceSaveMode.DeleteSpace, objSharedSpace)
+                objSharedSpace.SaveSharedSpace(JalraVex.SharedSpaceSaveMode.DeleteShareMode, objSharedSpace)
             Next
 
         Catch ex As Exception
