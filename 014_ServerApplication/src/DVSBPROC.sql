@@ -1995,16 +1995,6 @@ BEGIN
 END
 GO
 
--- Queues one alert mail (045's backup alerts, 002's alerts); 002 sends the PENDING rows. Also wanted by 002: made
--- again here without harm when that part brings its own.
-IF OBJECT_ID('ADDEMAILALERTQUEUE') IS NOT NULL DROP PROCEDURE ADDEMAILALERTQUEUE
-GO
-CREATE PROCEDURE ADDEMAILALERTQUEUE @EMAILALERTID VARCHAR(20) = NULL, @EMAILFROM NVARCHAR(500) = NULL,
-    @EMAILTO NVARCHAR(MAX) = NULL, @EMAILCC NVARCHAR(MAX) = NULL, @EMAILBCC NVARCHAR(MAX) = NULL,
-    @EMAILSUBJECT NVARCHAR(MAX) = NULL, @EMAILBODY NVARCHAR(MAX) = NULL, @ATTACHFILEID NVARCHAR(MAX) = NULL
-AS
-BEGIN
-    SET NOCOUNT ON
 -- ==== 002 EmailAlertService ====
 
 -- The e-mail alerts whose digest is due, with the user's name and address.
