@@ -145,15 +145,39 @@ Public Module ModMain
         GDViewer
         Email
         AutoCadDrawing
+        ' names the previewer (005) uses for the same kinds
+        None = Unknown
+        NoPreview = Unknown
+        RichText = RTF
+        Document = RTF
+        Documents = RTF
+        Sheet = SpreadSheet
+        PDF = GDViewer
+        Emails = Email
+        CAD = AutoCadDrawing
+        DrawingFile = AutoCadDrawing
+        DrawingPreview = AutoCadDrawing
+        lLText
     End Enum
     Public Enum LogLocation
         Client
         Server
         OCR
+        ' names the client parts (005, 009) use for the client's log
+        ExceptionLogs = Client
+        eventLog = Client
+        OCLX = Client
+        Local = Client
+        DMS = Client
+        All = Client
+        DV = Client
     End Enum
     Public Enum DocLoadType
         PhysicalPath
         MemoryStream
+        FileOnly
+        DocumentManager
+        edmsProcess
     End Enum
     Public Const PipeName = "MELRANEX_PIPE"
     Public Const strProfile_Sep As String = "♠"

@@ -256,7 +256,7 @@ Partial Public Class valvoTix
                 Case ViewerType.Email
                     'Email
 
-                    DvEmailViewer.LoadDocument(FileID, FilePath, FileFolderRight(FileID, RIGHT.READ, userid))
+                    DvEmailViewer.LoadDocument(FileID, FilePath, FileFolderRight(FileID, mainMod.RIGHT.READ, userid))
                     DvEmailViewer.ExportFileName = GetVersionAppendFileName()
 
                 Case ViewerType.DrawingFile

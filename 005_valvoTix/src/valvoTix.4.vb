@@ -98,7 +98,7 @@ Partial Public Class valvoTix
 
                     ' Only clipboard copy is gated here. The document itself is already loaded and
                     ' shown whatever the read right is.
-                    If FileFolderRight(FileID, RIGHT.READ, userid) = False Then
+                    If FileFolderRight(FileID, mainMod.RIGHT.READ, userid) = False Then
                         Me.rtfViewer.Options.Behavior.Copy = DevExpress.XtraRichEdit.DocumentCapability.Disabled
                     Else
                         Me.rtfViewer.Options.Behavior.Copy = DevExpress.XtraRichEdit.DocumentCapability.Default
@@ -126,7 +126,7 @@ Partial Public Class valvoTix
                     LastSSString = ""
                     tbSSSearch1.EditValue = ""
 
-                    If FileFolderRight(FileID, RIGHT.READ, userid) = False Then
+                    If FileFolderRight(FileID, mainMod.RIGHT.READ, userid) = False Then
                         Me.SheetViewer.Options.Behavior.Copy = DevExpress.XtraSpreadsheet.DocumentCapability.Disabled
                     Else
                         Me.SheetViewer.Options.Behavior.Copy = DevExpress.XtraSpreadsheet.DocumentCapability.Default
@@ -183,7 +183,7 @@ Partial Public Class valvoTix
 
                     ' The email viewer applies the read right itself. LoadStatus stays Success for
                     ' emails.
-                    DvEmailViewer.LoadDocument(byteArray.FileMemoryStream, FileID, FileName, FileFolderRight(FileID, RIGHT.READ, userid))
+                    DvEmailViewer.LoadDocument(byteArray.FileMemoryStream, FileID, FileName, FileFolderRight(FileID, mainMod.RIGHT.READ, userid))
                     DvEmailViewer.ExportFileName = GetVersionAppendFileName()
 
                 Case ViewerType.CAD
@@ -317,7 +317,7 @@ Partial Public Class valvoTix
         Try
             ' Export requires read right on the current file. Without it the user gets the A49
             ' message and nothing is written.
-            If Not FileFolderRight(FileID, RIGHT.READ, UserID) Then
+            If Not FileFolderRight(FileID, mainMod.RIGHT.READ, UserID) Then
                 XtraMessageBox.Show(My.Resources.A49, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
@@ -432,7 +432,7 @@ Partial Public Class valvoTix
 
     Private Sub tbRTFPrint_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tbRTFPrint.ItemClick
         Try
-            If Not FileFolderRight(FileID, RIGHT.READ, UserID) Then
+            If Not FileFolderRight(FileID, mainMod.RIGHT.READ, UserID) Then
                 XtraMessageBox.Show(My.Resources.A49, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
@@ -475,7 +475,7 @@ Partial Public Class valvoTix
         Try
             ' Same rule as the rich-edit print: read right first, then the audit event, then the
             ' preview.
-            If Not FileFolderRight(FileID, RIGHT.READ, UserID) Then
+            If Not FileFolderRight(FileID, mainMod.RIGHT.READ, UserID) Then
                 XtraMessageBox.Show(My.Resources.A49, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If

@@ -318,14 +318,14 @@ Partial Public Class valvoTix
         Try
             ' Rotate90FlipNone turns the page clockwise; the left button uses Rotate270FlipNone
             ' for a counter-clockwise turn.
-            gdPDFViewer.Rotate(Drawing.RotateFlipType.Rotate90FlipNone)
+            gdPDFViewer.Rotate(System.Drawing.RotateFlipType.Rotate90FlipNone)
         Catch ex As Exception
             WriteLogError(GalbeRio.ModMain.LogLocation.ExceptionLogs, ex)
         End Try
     End Sub
     Private Sub tbPDFRotateLeft_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tbPDFRotateLeft.ItemClick
         Try
-            gdPDFViewer.Rotate(Drawing.RotateFlipType.Rotate270FlipNone)
+            gdPDFViewer.Rotate(System.Drawing.RotateFlipType.Rotate270FlipNone)
         Catch ex As Exception
             WriteLogError(GalbeRio.ModMain.LogLocation.ExceptionLogs, ex)
         End Try

@@ -7,9 +7,6 @@ Imports GalbeRio
 Partial Public Class valvoTix
     Inherits System.Windows.Forms.UserControl
 
-    Public Property FileID As String
-    Private Property UserID As String
-    Private Property FileName As String
 
     Private Sub miInitialView_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles miInitialView.ItemClick
         Try
@@ -186,7 +183,7 @@ Partial Public Class valvoTix
         Try
 
             ' Export, print and save-to-local all require the READ right on the file.
-            If Not FileFolderRight(FileID, RIGHT.READ, UserID) Then
+            If Not FileFolderRight(FileID, mainMod.RIGHT.READ, UserID) Then
                 DevExpress.XtraEditors.XtraMessageBox.Show(My.Resources.Resources.A49, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
@@ -231,7 +228,7 @@ Partial Public Class valvoTix
 
     Private Sub tbCADPrint_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbCADPrint.ItemClick
         Try
-            If Not FileFolderRight(FileID, RIGHT.READ, UserID) Then
+            If Not FileFolderRight(FileID, mainMod.RIGHT.READ, UserID) Then
                 DevExpress.XtraEditors.XtraMessageBox.Show(My.Resources.Resources.A49, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
@@ -537,7 +534,7 @@ Partial Public Class valvoTix
 
     Private Sub btnSaveToLocalComputer_ItemClick(sender As Object, e As ItemClickEventArgs) Handles btnSSSaveToLocalComputer.ItemClick
         Try
-            If Not FileFolderRight(FileID, RIGHT.READ, UserID) Then
+            If Not FileFolderRight(FileID, mainMod.RIGHT.READ, UserID) Then
                 DevExpress.XtraEditors.XtraMessageBox.Show(My.Resources.Resources.A49, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
