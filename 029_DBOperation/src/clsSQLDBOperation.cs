@@ -27,10 +27,14 @@ namespace DBOperation
         /// <summary>The error of the last failed open, or Nothing.</summary>
         public Exception sqlException { get; private set; }
 
+        /// <summary>The connection string of the connection made last (GalbeRio's clsFileStream opens its own on it).</summary>
+        public static string LastConnectionString { get; private set; }
+
         public clsSQLDBOperation() { }
 
         public clsSQLDBOperation(string connectionString)
         {
+            LastConnectionString = connectionString;
             sqlcmd = new SqlCommand();
             try
             {
