@@ -341,7 +341,8 @@ namespace EvneTor
         public enum DocLoadType
         {
             PhysicalPath = 0,
-            MemoryStream
+            MemoryStream,
+            edmsProcess
         }
 
         public enum DocumentLoadStatus
