@@ -171,6 +171,7 @@ Public Module ModMain
         DMS = Client
         All = Client
         DV = Client
+        File = Client
     End Enum
     Public Enum DocLoadType
         PhysicalPath
@@ -192,6 +193,10 @@ Public Module ModMain
                 WriteLogOCR(ex.ToString)
         End Select
         If ModMain.show_error = True Then MessageBox.Show(ex.ToString)
+    End Sub
+    ''' <summary>The client's log (025 names only the error).</summary>
+    Public Sub WriteLogError(ByVal ex As Exception)
+        WriteLogError(LogLocation.Client, ex)
     End Sub
     Public Sub WriteLog(ByVal action As String)
         Dim myFilesw As StreamWriter

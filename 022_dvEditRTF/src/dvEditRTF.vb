@@ -298,7 +298,7 @@ Partial Public Class dvEditRTF
 
     End Sub
 
-    Private Sub FileSaveItem1_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub FileSaveItem1_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles FileSaveItem1.ItemClick
         Try
             Dim oArg As New DocumentSaveArg
             oArg.FileID = FileID

@@ -59,4 +59,72 @@ Partial Class dvEditSpreadSheet
     Friend WithEvents DefinedNameListItem1 As DevExpress.XtraSpreadsheet.UI.DefinedNameListItem
     Friend WithEvents SpreadsheetCommandBarButtonItem126 As DevExpress.XtraSpreadsheet.UI.SpreadsheetCommandBarButtonItem
 
+    Friend WithEvents SpreadsheetCommandBarButtonItem3 As DevExpress.XtraSpreadsheet.UI.SpreadsheetCommandBarButtonItem
+    Friend WithEvents FileRibbonPageGroup1 As DevExpress.XtraBars.Ribbon.RibbonPageGroup
+
+    'Required by the Windows Form Designer
+    <System.Diagnostics.DebuggerStepThrough()>
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Me.xlsViewer = New DevExpress.XtraSpreadsheet.SpreadsheetControl()
+        Me.RibbonControl1 = New DevExpress.XtraBars.Ribbon.RibbonControl()
+        Me.SpreadsheetCommandBarButtonItem3 = New DevExpress.XtraSpreadsheet.UI.SpreadsheetCommandBarButtonItem()
+        Me.FileCheckInItem1 = New DevExpress.XtraBars.BarButtonItem()
+        Me.FileUndoCheckout = New DevExpress.XtraBars.BarButtonItem()
+        Me.HomeRibbonPage1 = New DevExpress.XtraSpreadsheet.UI.HomeRibbonPage()
+        Me.FileRibbonPageGroup1 = New DevExpress.XtraBars.Ribbon.RibbonPageGroup()
+        Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
+        CType(Me.RibbonControl1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'RibbonControl1
+        '
+        Me.RibbonControl1.Items.AddRange(New DevExpress.XtraBars.BarItem() {Me.SpreadsheetCommandBarButtonItem3, Me.FileCheckInItem1, Me.FileUndoCheckout})
+        Me.RibbonControl1.Name = "RibbonControl1"
+        Me.RibbonControl1.Pages.AddRange(New DevExpress.XtraBars.Ribbon.RibbonPage() {Me.HomeRibbonPage1})
+        '
+        'SpreadsheetCommandBarButtonItem3
+        '
+        Me.SpreadsheetCommandBarButtonItem3.Caption = "Save"
+        Me.SpreadsheetCommandBarButtonItem3.Name = "SpreadsheetCommandBarButtonItem3"
+        '
+        'FileCheckInItem1
+        '
+        Me.FileCheckInItem1.Caption = "Check In"
+        Me.FileCheckInItem1.Name = "FileCheckInItem1"
+        '
+        'FileUndoCheckout
+        '
+        Me.FileUndoCheckout.Caption = "Undo Check Out"
+        Me.FileUndoCheckout.Name = "FileUndoCheckout"
+        '
+        'HomeRibbonPage1
+        '
+        Me.HomeRibbonPage1.Groups.AddRange(New DevExpress.XtraBars.Ribbon.RibbonPageGroup() {Me.FileRibbonPageGroup1})
+        Me.HomeRibbonPage1.Text = "Home"
+        '
+        'FileRibbonPageGroup1
+        '
+        Me.FileRibbonPageGroup1.ItemLinks.AddRange(New DevExpress.XtraBars.BarItem() {Me.SpreadsheetCommandBarButtonItem3, Me.FileCheckInItem1, Me.FileUndoCheckout})
+        Me.FileRibbonPageGroup1.Text = "File"
+        '
+        'xlsViewer
+        '
+        Me.xlsViewer.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.xlsViewer.MenuManager = Me.RibbonControl1
+        Me.xlsViewer.Name = "xlsViewer"
+        '
+        'dvEditSpreadSheet
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.Controls.Add(Me.xlsViewer)
+        Me.Controls.Add(Me.RibbonControl1)
+        Me.Name = "dvEditSpreadSheet"
+        Me.Size = New System.Drawing.Size(800, 500)
+        CType(Me.RibbonControl1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+
 End Class

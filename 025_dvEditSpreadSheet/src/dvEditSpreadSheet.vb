@@ -253,7 +253,7 @@ Partial Public Class dvEditSpreadSheet
         End Try
     End Sub
 
-    Private Sub FileCheckInItem1_ItemClick(sender As Object, e As ItemClickEventArgs)
+    Private Sub FileCheckInItem1_ItemClick(sender As Object, e As ItemClickEventArgs) Handles FileCheckInItem1.ItemClick
         Try
             Dim Callback As New DocumentSaveArg
             Callback.FileID = FileID
@@ -302,7 +302,7 @@ Partial Public Class dvEditSpreadSheet
         End Try
     End Sub
 
-    Private Sub Timer1_Tick(sender As Object, e As EventArgs)
+    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         Try
             Dim Callback As New DocumentSaveArg
             Callback.FileID = FileID
@@ -323,7 +323,7 @@ Partial Public Class dvEditSpreadSheet
         End Try
     End Sub
 
-    Private Sub FileUndoCheckout_ItemClick(sender As Object, e As ItemClickEventArgs)
+    Private Sub FileUndoCheckout_ItemClick(sender As Object, e As ItemClickEventArgs) Handles FileUndoCheckout.ItemClick
         Try
             Dim Callback As New DocumentSaveArg
             Callback.FileID = FileID
