@@ -485,12 +485,13 @@ GO
 
 -- ==== clsFileStream (004; 005, 022, 025, 038) and the downloads of 002, 009, 040, 042, 052 ====
 
--- The stored size of a document: INIT 0 a file's DOCUMENT in CONTAINER; 1 (a file version) and 2 (a workflow
--- document) have no stored content here: 0.
+-- The stored size of a document: INIT 0 a file's DOCUMENT in CONTAINER, 1 a file version's in FILEVERSION; 2 (a
+-- workflow document) has no stored content here: 0.
 CREATE FUNCTION DBO.GET_FILESIZE (@INIT CHAR(1), @FID VARCHAR(20))
 RETURNS BIGINT
 AS
 BEGIN
+    IF @INIT = '1' RETURN ISNULL((SELECT DATALENGTH(DOCUMENT) FROM FILEVERSION WHERE FILEID = @FID), 0)
     RETURN ISNULL((SELECT DATALENGTH(DOCUMENT) FROM CONTAINER WHERE FILEID = @FID AND @INIT = '0'), 0)
 END
 GO
