@@ -51,3 +51,7 @@ INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('2FA_MOBILE', 'FALSE')
 GO
 INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('2FA_REMEMBER', NULL)
 GO
+
+-- 015: a new database is at the current release, the last of the database updater's version history.
+UPDATE SETTING SET DBVERSION = '17.0' WHERE SR_NO = 1
+GO

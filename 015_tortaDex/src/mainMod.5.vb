@@ -91,7 +91,7 @@ Partial Module mainMod
             Const LIMIT As Int16 = 6
             For iCnt = 0 To LIMIT
                 Try
-                    curDrv = System.Environment.GetFolderPath(System.Environment.SpecialFolder.System).Substring(0, 2)
+                    curDrv = Left(System.Environment.GetFolderPath(System.Environment.SpecialFolder.System), 2)
                     Dim disk As ManagementObject = New ManagementObject("win32_logicaldisk.deviceid='" & curDrv & "'")
                     disk.Get()
                     Return disk("VolumeSerialNumber").ToString
