@@ -696,7 +696,7 @@ Module main_module
         Try
             alFileList = New ArrayList
             For i As Integer = 0 To fileName.Length - 1
-                Dim Str As String() = fileName(i).ToString.Split("\")
+                Dim Str As String() = fileName(i).ToString.Split("\"c, "/"c)
                 Dim strfileName As String = Str.Last
                 If strfileName.ToUpper.EndsWith(".BAK") Then
                     Dim strLen As Integer = strfileName.Length
@@ -723,7 +723,7 @@ Module main_module
         Try
             alFileList = New ArrayList
             For i As Integer = 0 To filename.Length - 1
-                Dim Str As String() = filename(i).ToString.Split("\")
+                Dim Str As String() = filename(i).ToString.Split("\"c, "/"c)
                 Dim strfileName As String = Str.Last
                 If strfileName.ToUpper.EndsWith(".BAK") Then
                     Dim strLen As Integer = strfileName.Length
