@@ -54,6 +54,14 @@ key.SetValue("DocsLocation", docs);
 key.SetValue("InstallDBbyUs", "True");
 key.SetValue("FileStreamExist", "True");
 key.Close();
+// The scheduled backup's settings as setup leaves them (014 fmrser's defaults and the folder frmSetup asks for):
+// DVSB_BACKUP (~/DVSB Backup), one file per full backup, every set kept, no scheduled full backup yet.
+var bkey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"Software\Melranex\DVSB\Server");
+string backup = (string)env["DVSB_BACKUP"] ?? Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.UserProfile), "DVSB Backup");
+Directory.CreateDirectory(backup);
+foreach (var v in new[] { new[] { "schBackupLocation", backup }, new[] { "SPLITSCHBACKUP", "1" }, new[] { "bkSets", "-1" }, new[] { "backupflag", "manual" } })
+    if (bkey.GetValue(v[0]) == null) bkey.SetValue(v[0], v[1]);
+bkey.Close();
 // The log folders the installer makes (the programs write DVServer_Log.log and DVClient_Log.log there).
 foreach (var f in new[] { System.Environment.SpecialFolder.CommonApplicationData, System.Environment.SpecialFolder.ApplicationData })
     try { System.IO.Directory.CreateDirectory(System.IO.Path.Combine(System.Environment.GetFolderPath(f), "Melranex")); } catch (System.Exception) { }

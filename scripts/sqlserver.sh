@@ -2,7 +2,7 @@
 # Starts the SQL Server stand-in (stubs/SqlServer) on 127.0.0.1, creates the database from 014's scripts the way
 # setup does and sets the registry values the programs read under Mono. Usage: scripts/sqlserver.sh [start|stop]
 # Settings (environment): SQLSTANDIN_PORT (14333), SQLSTANDIN_DATA (~/.dvsb-sqlserver), DVSB_DB (DVSB),
-# DVSB_DOCS (~/DVSB Data), DVSB_SAPWD (standin).
+# DVSB_DOCS (~/DVSB Data), DVSB_SAPWD (standin), DVSB_BACKUP (~/DVSB Backup, the scheduled backup's folder).
 set -e
 root="$(cd "$(dirname "$0")/.." && pwd)"
 export SQLSTANDIN_PORT="${SQLSTANDIN_PORT:-14333}" DVSB_DB="${DVSB_DB:-DVSB}" DVSB_SAPWD="${DVSB_SAPWD:-standin}"

@@ -150,7 +150,7 @@ Module main_module
                         If Not blnBkVerify Then
                             Exit Sub
                         End If
-                        backupdocs1(strDocsLocation)
+                        If Directory.Exists(strDocsLocation) Then backupdocs1(strDocsLocation)
 
                         Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("lastIncrementalfolderpath", incremental_folderpath)
 
@@ -248,8 +248,8 @@ Module main_module
             full_lastbackupdate = Directory.GetCreationTime(full_path_temp)
             ' Back Up DB
             backupdb1(full_path, "Full")
-            ' The documents go beside the database backup, in the set's Docs folder.
-            If blnBkVerify AndAlso copyDirectory(strDocsLocation, full_path & "\" & documentFolderName) Then Throw New IOException(Message("BR41"))
+            ' The documents (when the repository keeps them as files) go beside the database backup, in the set's Docs folder.
+            If blnBkVerify AndAlso Directory.Exists(strDocsLocation) AndAlso copyDirectory(strDocsLocation, full_path & "\" & documentFolderName) Then Throw New IOException(Message("BR41"))
             WriteLogServer("Full Backup blnBkVerify=" & blnBkVerify & " bksets=" & bkSets)
             ' A negative bkSets turns pruning off. Pruning runs only after the new set has
             ' verified, so an unverified set never displaces an older one.
