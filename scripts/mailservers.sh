@@ -19,7 +19,7 @@ fi
 mkdir -p "$data/smtp/tmp" "$data/smtp/new" "$data/smtp/cur" "$data/run" "$data/home"
 if ! listening "$smtp_port"; then
   nohup /usr/bin/python3 -m aiosmtpd -n -l "127.0.0.1:$smtp_port" -c aiosmtpd.handlers.Mailbox "$data/smtp" \
-    >"$data/smtp.log" 2>&1 &
+    </dev/null >"$data/smtp.log" 2>&1 &
   echo $! >"$data/smtp.pid"
 fi
 # Dovecot keeps mail as a user other than root: as root the mailbox belongs to the dovecot user.
@@ -65,7 +65,8 @@ service imap-login {
 }
 EOF
 echo "$user:{PLAIN}$pass" >"$data/users"
-listening "$imap_port" || /usr/sbin/dovecot -c "$data/dovecot.conf"
+# (the servers keep no descriptor of the caller's, so a caller reading this script's output sees it end)
+listening "$imap_port" || /usr/sbin/dovecot -c "$data/dovecot.conf" </dev/null >>"$data/dovecot.log" 2>&1
 for i in $(seq 1 100); do listening "$smtp_port" && listening "$imap_port" && break; sleep 0.1; done
 listening "$smtp_port" || { cat "$data/smtp.log"; exit 1; }
 listening "$imap_port" || { cat "$data/dovecot.log"; exit 1; }
