@@ -1,14 +1,16 @@
 #!/usr/bin/env bash
 # Starts the mail servers the services use, on 127.0.0.1, from Debian's packages: an SMTP server (python3-aiosmtpd)
 # that keeps each mail it receives in the Maildir $MAIL_DATA/smtp, and an IMAP server (dovecot-imapd, with a local
-# configuration in $MAIL_DATA) holding one mailbox, user $MAIL_IMAP_USER with password $MAIL_IMAP_PASS, without TLS.
+# configuration in $MAIL_DATA) holding one mailbox, user $MAIL_IMAP_USER, without TLS. With MAIL_IMAP_PASS empty (the
+# default) the mailbox takes the user with any password: a job whose password is left empty reaches it (a stored
+# password is decrypted through the placeholder key, so no job gets it back).
 # Enter them in the Server Manager's E-mail Setup (SMTP host 127.0.0.1, port $MAIL_SMTP_PORT, SSL off) and E-mail
 # Capture (IMAP host 127.0.0.1, port $MAIL_IMAP_PORT) tabs. Usage: scripts/mailservers.sh [start|stop]
 # Settings (environment): MAIL_SMTP_PORT (10025), MAIL_IMAP_PORT (10143), MAIL_DATA (~/.dvsb-mail),
-# MAIL_IMAP_USER (capture), MAIL_IMAP_PASS (capture).
+# MAIL_IMAP_USER (capture), MAIL_IMAP_PASS (empty).
 set -e
 smtp_port="${MAIL_SMTP_PORT:-10025}" imap_port="${MAIL_IMAP_PORT:-10143}"
-data="${MAIL_DATA:-$HOME/.dvsb-mail}" user="${MAIL_IMAP_USER:-capture}" pass="${MAIL_IMAP_PASS:-capture}"
+data="${MAIL_DATA:-$HOME/.dvsb-mail}" user="${MAIL_IMAP_USER:-capture}" pass="${MAIL_IMAP_PASS:-}"
 listening() { (exec 3<>"/dev/tcp/127.0.0.1/$1") 2>/dev/null; }
 
 if [ "$1" = "stop" ]; then
@@ -64,7 +66,7 @@ service imap-login {
   chroot =
 }
 EOF
-echo "$user:{PLAIN}$pass" >"$data/users"
+if [ -n "$pass" ]; then echo "$user:{PLAIN}$pass" >"$data/users"; else echo "$user:::::::nopassword=y" >"$data/users"; fi
 # (the servers keep no descriptor of the caller's, so a caller reading this script's output sees it end)
 listening "$imap_port" || /usr/sbin/dovecot -c "$data/dovecot.conf" </dev/null >>"$data/dovecot.log" 2>&1
 for i in $(seq 1 100); do listening "$smtp_port" && listening "$imap_port" && break; sleep 0.1; done
