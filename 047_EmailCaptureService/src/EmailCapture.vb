@@ -119,7 +119,7 @@ Public Class EmailCapture
 
 #Region "Fetch Email Timer Process Start"
     Private Sub EmailFetchProcessStart()
-
+        ChilkatEmailFetchProcessStart()
     End Sub
 
 #End Region
