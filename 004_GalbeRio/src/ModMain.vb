@@ -145,15 +145,40 @@ Public Module ModMain
         GDViewer
         Email
         AutoCadDrawing
+        ' names the previewer (005) uses for the same kinds
+        None = Unknown
+        NoPreview = Unknown
+        RichText = RTF
+        Document = RTF
+        Documents = RTF
+        Sheet = SpreadSheet
+        PDF = GDViewer
+        Emails = Email
+        CAD = AutoCadDrawing
+        DrawingFile = AutoCadDrawing
+        DrawingPreview = AutoCadDrawing
+        lLText
     End Enum
     Public Enum LogLocation
         Client
         Server
         OCR
+        ' names the client parts (005, 009) use for the client's log
+        ExceptionLogs = Client
+        eventLog = Client
+        OCLX = Client
+        Local = Client
+        DMS = Client
+        All = Client
+        DV = Client
+        File = Client
     End Enum
     Public Enum DocLoadType
         PhysicalPath
         MemoryStream
+        FileOnly
+        DocumentManager
+        edmsProcess
     End Enum
     Public Const PipeName = "MELRANEX_PIPE"
     Public Const strProfile_Sep As String = "♠"
@@ -168,6 +193,10 @@ Public Module ModMain
                 WriteLogOCR(ex.ToString)
         End Select
         If ModMain.show_error = True Then MessageBox.Show(ex.ToString)
+    End Sub
+    ''' <summary>The client's log (025 names only the error).</summary>
+    Public Sub WriteLogError(ByVal ex As Exception)
+        WriteLogError(LogLocation.Client, ex)
     End Sub
     Public Sub WriteLog(ByVal action As String)
         Dim myFilesw As StreamWriter
