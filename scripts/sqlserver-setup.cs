@@ -53,6 +53,14 @@ key.SetValue("Adminpwd", pwd);
 key.SetValue("DocsLocation", docs);
 key.SetValue("InstallDBbyUs", "True");
 key.SetValue("FileStreamExist", "True");
+// The language the installer was run in (the alert service, 002, starts its timers only when it is set).
+key.SetValue("LNCULTURE", "en-US");
+key.Close();
+// The e-mail capture service (047) reads the same values under its own key.
+key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"Software\Melranex\TORRIVEL\Server");
+key.SetValue("SQLInstanceName", instance);
+key.SetValue("DBName", db);
+key.SetValue("TORRIVELSa", pwd);
 key.Close();
 // The log folders the installer makes (the programs write DVServer_Log.log and DVClient_Log.log there).
 foreach (var f in new[] { System.Environment.SpecialFolder.CommonApplicationData, System.Environment.SpecialFolder.ApplicationData })
