@@ -1,14 +1,16 @@
 #!/usr/bin/env bash
 # Starts the mail servers the services use, on 127.0.0.1, from Debian's packages: an SMTP server (python3-aiosmtpd)
 # that keeps each mail it receives in the Maildir $MAIL_DATA/smtp, and an IMAP server (dovecot-imapd, with a local
-# configuration in $MAIL_DATA) holding one mailbox, user $MAIL_IMAP_USER with password $MAIL_IMAP_PASS, without TLS.
+# configuration in $MAIL_DATA) holding one mailbox, user $MAIL_IMAP_USER, without TLS. With MAIL_IMAP_PASS empty (the
+# default) the mailbox takes the user with any password: a job whose password is left empty reaches it (a stored
+# password is decrypted through the placeholder key, so no job gets it back).
 # Enter them in the Server Manager's E-mail Setup (SMTP host 127.0.0.1, port $MAIL_SMTP_PORT, SSL off) and E-mail
 # Capture (IMAP host 127.0.0.1, port $MAIL_IMAP_PORT) tabs. Usage: scripts/mailservers.sh [start|stop]
 # Settings (environment): MAIL_SMTP_PORT (10025), MAIL_IMAP_PORT (10143), MAIL_DATA (~/.dvsb-mail),
-# MAIL_IMAP_USER (capture), MAIL_IMAP_PASS (capture).
+# MAIL_IMAP_USER (capture), MAIL_IMAP_PASS (empty).
 set -e
 smtp_port="${MAIL_SMTP_PORT:-10025}" imap_port="${MAIL_IMAP_PORT:-10143}"
-data="${MAIL_DATA:-$HOME/.dvsb-mail}" user="${MAIL_IMAP_USER:-capture}" pass="${MAIL_IMAP_PASS:-capture}"
+data="${MAIL_DATA:-$HOME/.dvsb-mail}" user="${MAIL_IMAP_USER:-capture}" pass="${MAIL_IMAP_PASS:-}"
 listening() { (exec 3<>"/dev/tcp/127.0.0.1/$1") 2>/dev/null; }
 
 if [ "$1" = "stop" ]; then
@@ -19,7 +21,7 @@ fi
 mkdir -p "$data/smtp/tmp" "$data/smtp/new" "$data/smtp/cur" "$data/run" "$data/home"
 if ! listening "$smtp_port"; then
   nohup /usr/bin/python3 -m aiosmtpd -n -l "127.0.0.1:$smtp_port" -c aiosmtpd.handlers.Mailbox "$data/smtp" \
-    >"$data/smtp.log" 2>&1 &
+    </dev/null >"$data/smtp.log" 2>&1 &
   echo $! >"$data/smtp.pid"
 fi
 # Dovecot keeps mail as a user other than root: as root the mailbox belongs to the dovecot user.
@@ -64,8 +66,9 @@ service imap-login {
   chroot =
 }
 EOF
-echo "$user:{PLAIN}$pass" >"$data/users"
-listening "$imap_port" || /usr/sbin/dovecot -c "$data/dovecot.conf"
+if [ -n "$pass" ]; then echo "$user:{PLAIN}$pass" >"$data/users"; else echo "$user:::::::nopassword=y" >"$data/users"; fi
+# (the servers keep no descriptor of the caller's, so a caller reading this script's output sees it end)
+listening "$imap_port" || /usr/sbin/dovecot -c "$data/dovecot.conf" </dev/null >>"$data/dovecot.log" 2>&1
 for i in $(seq 1 100); do listening "$smtp_port" && listening "$imap_port" && break; sleep 0.1; done
 listening "$smtp_port" || { cat "$data/smtp.log"; exit 1; }
 listening "$imap_port" || { cat "$data/dovecot.log"; exit 1; }
