@@ -1,38 +1,17 @@
 Imports System.Data.SqlClient
-Imports System.Net
-Imports System.Net.Sockets
 Imports DBOperation
 Imports Microsoft.Win32.TaskScheduler
 
-' The mail servers of scripts/mailservers.sh on free ports; the SMTP server keeps each mail in a Maildir.
 Partial Public NotInheritable Class SqlServerFixture
     Public Shared Root As String = Path.Combine(Path.GetTempPath(), "h052-" & Guid.NewGuid.ToString("N"))
-    Public Shared SmtpPort As Integer = FreePort()
+    ' The project's mail servers (scripts/mailservers.sh) on free ports.
+    Public Shared ReadOnly Mail As New MailServers
 
-    Private Shared Function FreePort() As Integer
-        Dim l As New TcpListener(IPAddress.Loopback, 0)
-        l.Start()
-        FreePort = CType(l.LocalEndpoint, IPEndPoint).Port
-        l.Stop()
-    End Function
-
-    Private Shared Sub MailServers(ByVal command As String)
-        Dim dir As String = ScriptDir
-        Do Until File.Exists(Path.Combine(dir, "scripts", "mailservers.sh"))
-            dir = Path.GetDirectoryName(dir)
-        Loop
-        Dim psi As New Diagnostics.ProcessStartInfo("bash", """" & Path.Combine(dir, "scripts", "mailservers.sh") & """ " & command) With {.UseShellExecute = False}
-        psi.EnvironmentVariables("MAIL_SMTP_PORT") = CStr(SmtpPort)
-        psi.EnvironmentVariables("MAIL_IMAP_PORT") = CStr(FreePort())
-        psi.EnvironmentVariables("MAIL_DATA") = Path.Combine(Root, "mail")
-        Diagnostics.Process.Start(psi).WaitForExit()
-    End Sub
-
-    ' Mail settings as 014's E-mail Setup tab stores them; a profile with a date index, a folder and its documents;
-    ' (the task of each job, as 014's E-mail Jobs tab registers it with a daily trigger, is made by Job).
+    ' Mail settings as 014's E-mail Setup tab stores them; a profile with a date index, a folder and its documents.
+    ' The task of each job (as 014's E-mail Jobs tab registers it, with a daily trigger) is made by Job.
     Private Sub Seed(ByVal c As SqlConnection)
         RunScript(c, "DEFAULTEFORMS.sql")
-        For Each t As String() In {({"SMTPHOST", "127.0.0.1"}), ({"SMTPPORTNO", CStr(SmtpPort)}), ({"ENABLEDSSL", "False"}), ({"SENDEREMAIL", "dms@corp.example"})}
+        For Each t As String() In {({"SMTPHOST", "127.0.0.1"}), ({"SMTPPORTNO", CStr(Mail.SmtpPort)}), ({"ENABLEDSSL", "False"}), ({"SENDEREMAIL", "dms@corp.example"})}
             Exec(c, "UPDATE SERVERSETTINGS SET TAGVAL=@p1 WHERE TAGNAME=@p0", t)
         Next
         Exec(c, "INSERT INTO PROFILE (PROFILEID,PROFILENAME) VALUES ('PR0001','Contracts')")
@@ -48,11 +27,10 @@ Partial Public NotInheritable Class SqlServerFixture
 
     Private Sub Started()
         Environment.SetEnvironmentVariable("TASKSCHEDULER_STANDIN_DIR", Path.Combine(Root, "tasks"))
-        MailServers("start")
     End Sub
 
     Private Sub Stopping()
-        MailServers("stop")
+        Mail.Dispose()
     End Sub
 End Class
 
@@ -91,10 +69,9 @@ Public Class EmailJobRunTests
 
     ' The mails the SMTP server received during the run of job id.
     Private Shared Function RunAndReceive(ByVal id As Integer) As String()
-        Dim box As String = Path.Combine(SqlServerFixture.Root, "mail", "smtp", "new")
-        Dim before As String() = If(Directory.Exists(box), Directory.GetFiles(box), New String() {})
+        Dim before As String() = SqlServerFixture.Mail.Received()
         Run(id)
-        Return Directory.GetFiles(box).Except(before).Select(Function(f) File.ReadAllText(f)).ToArray()
+        Return SqlServerFixture.Mail.Received().Except(before).ToArray()
     End Function
 
     <Fact>
