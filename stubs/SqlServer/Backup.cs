@@ -4,7 +4,7 @@
 // the database, the backup set, its kind, the stripe and a checksum of the whole copy. A DIFFERENTIAL backup holds
 // the whole database as it stands (restoring the full and then it gives the same result) and needs a full backup
 // taken before it, as SQL Server does. A device holds one backup set: the last written. MOVE is accepted and left
-// aside (the stand-in keeps its databases in its data folder).
+// aside (the stand-in keeps its databases in its data folder). Backslashes in the paths separate folders, as on Windows.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -56,7 +56,7 @@ namespace SqlServerStandIn
                 int e = b, w = t.FindIndex(a, b - a, x => x.Is("WITH"));
                 if (w >= 0) e = w;
                 if (e > a + 2 && t[a + 1].IsOp("=") && (t[a].Is("DISK") || t[a].Is("TAPE") || t[a].Is("URL")))
-                    st.Disks.Add(Convert.ToString(s.Eval(t.GetRange(a + 2, e - a - 2), f)));
+                    st.Disks.Add(Local(Convert.ToString(s.Eval(t.GetRange(a + 2, e - a - 2), f))));
                 else if (e > a && w < 0) Option(s, f, t, a, e, st);
                 if (w >= 0) Option(s, f, t, w + 1, b, st);
             }
@@ -70,6 +70,9 @@ namespace SqlServerStandIn
             if (b > a + 2 && t[a + 1].IsOp("=")) st.With[t[a].U] = s.Eval(t.GetRange(a + 2, b - a - 2), f);
             else st.With[t[a].U] = true;
         }
+
+        // The clients name Windows paths: here a backslash separates folders too.
+        static string Local(string path) => Path.DirectorySeparatorChar == '/' ? path.Replace('\\', '/') : path;
 
         static string DbFile(string db) => Session.DbFile(db) ?? throw new SqlError(911, "Database '" + db + "' does not exist. Make sure that the name is entered correctly.");
         static string LastFull(string db) => Path.Combine(Program.DataDir, db + ".lastfull");
