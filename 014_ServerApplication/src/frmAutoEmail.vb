@@ -49,6 +49,7 @@ Public Class frmAutoEmail
         ObveFen1.ConnectionString = connectionString
         ObveFen1.Mode = mode
         ObveFen1.cId = cId
+        AddHandler ObveFen1.DeleteScheduler, AddressOf deleteEmailScheduler
     End Sub
     Public Sub CreateScheduler() Handles ObveFen1.CreateScheduler
         Dim TaskSchedulerWindow As New WindowsTaskScheduler

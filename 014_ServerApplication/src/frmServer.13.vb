@@ -748,6 +748,50 @@ Partial Public Class frmServer
         End Try
     End Sub
 
+    Private Sub btnNewRule_Click(sender As Object, e As EventArgs) Handles btnNewRule.Click
+        OpenEmailJob(obveFen.EmailFileOpenMode.ADD, 0)
+    End Sub
+
+    Private Sub btnEditRule_Click(sender As Object, e As EventArgs) Handles btnEditRule.Click, gvAutoEmailConfig.DoubleClick
+        If gvAutoEmailConfig.FocusedRowHandle < 0 Then Exit Sub
+        OpenEmailJob(obveFen.EmailFileOpenMode.EDIT, CInt(gvAutoEmailConfig.GetFocusedRowCellValue("JOBID")))
+    End Sub
+
+    Private Sub OpenEmailJob(ByVal mode As obveFen.EmailFileOpenMode, ByVal jobId As Integer)
+        Try
+            Using f As New frmAutoEmail(mode, jobId)
+                f.ShowDialog(Me)
+            End Using
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+        FillEmailJobs()
+    End Sub
+
+    ''' <summary>The job's row, its attachments and its task, under the name frmAutoEmail registers it.</summary>
+    Private Sub btnDeleteRule_Click(sender As Object, e As EventArgs) Handles btnDeleteRule.Click
+        Try
+            If gvAutoEmailConfig.FocusedRowHandle < 0 Then Exit Sub
+            If XtraMessageBox.Show(Message("AES20"), strDVTitleServer, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then Exit Sub
+            objDB.cmdExecuteNonQuery("DELETE FROM EMAILJOBATTACHMENTS WHERE JOBID=@JOBID; DELETE FROM EMAILJOBCONFIGURATION WHERE JOBID=@JOBID",
+                                     New ArrayList From {"JOBID"}, New ArrayList From {CInt(gvAutoEmailConfig.GetFocusedRowCellValue("JOBID"))})
+            Using ts As New TaskService
+                Dim task As String = "Melranex Email Job - " & gvAutoEmailConfig.GetFocusedRowCellValue("JOBNAME").ToString
+                If ts.GetTask(task) IsNot Nothing Then ts.RootFolder.DeleteTask(task, True)
+            End Using
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+        FillEmailJobs()
+    End Sub
+
+    Private Sub gvAutoEmailConfig_MouseUp(sender As Object, e As MouseEventArgs) Handles gvAutoEmailConfig.MouseUp
+        btnEditRule.Enabled = gvAutoEmailConfig.FocusedRowHandle >= 0
+        btnDeleteRule.Enabled = btnEditRule.Enabled
+    End Sub
+
     ''' <summary>The e-mails that could not be sent (GET_EMAILALERTQUEUELOG 'FAIL'), newest first.</summary>
     Private Sub FillEmailLog()
         Try
@@ -760,11 +804,101 @@ Partial Public Class frmServer
         End Try
     End Sub
 
+    ''' <summary>Purges the failed e-mails queued before the chosen day, as 035's e-mail log does.</summary>
+    Private Sub btnPurgeEmail_Click(sender As Object, e As EventArgs) Handles btnPurgeEmail.Click
+        Try
+            If dtPurgeEmail.Text = "" Then Exit Sub
+            If XtraMessageBox.Show(Message("EL1"), strDVTitleServer, MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
+                objDB.cmdExecuteNonQuery("DELETE FROM EMAILALERTQUEUE WHERE SENDSTATUS='FAIL' AND SRDATETIME<@DAY", New ArrayList From {"DAY"}, New ArrayList From {dtPurgeEmail.DateTime.Date})
+            End If
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        Finally
+            dtPurgeEmail.Text = ""
+            FillEmailLog()
+        End Try
+    End Sub
+
+    Private Sub dtPurgeEmail_EditValueChanged(sender As Object, e As EventArgs) Handles dtPurgeEmail.EditValueChanged
+        btnPurgeEmail.Enabled = True
+    End Sub
+
     Private Sub FillDataExport()
         Try
-            ShowList(gdDataExport, gvDataExport, objDB.cmdDataTable("SELECT JOBID,JOBNAME,EXPORTTO,LASTFILEMODTIME FROM EXP_DATAEXPORTJOBS ORDER BY JOBNAME"),
-                     {"JOBNAME", "EXPORTTO", "LASTFILEMODTIME"}, {My.Resources.GridCap_JobName, My.Resources.Cap_Location, My.Resources.GridCap_Last_Run})
+            ShowList(gdDataExport, gvDataExport, objDB.cmdDataTable("SELECT JOBID,JOBNAME,SOURCE,EXPORTTO,LASTFILEMODTIME FROM EXP_DATAEXPORTJOBS ORDER BY JOBNAME"),
+                     {"JOBNAME", "SOURCE", "EXPORTTO", "LASTFILEMODTIME"}, {My.Resources.GridCap_JobName, My.Resources.Grid_Cap_FileFrom, My.Resources.Cap_Location, My.Resources.GridCap_Last_Run})
             btnEditDataExport.Enabled = gvDataExport.RowCount > 0
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub btnNewDataExport_Click(sender As Object, e As EventArgs) Handles btnNewDataExport.Click
+        OpenDataExport(frmDataExportEntry.OpenMode.NewEntry, 0)
+    End Sub
+
+    Private Sub btnEditDataExport_Click(sender As Object, e As EventArgs) Handles btnEditDataExport.Click, gdDataExport.DoubleClick
+        If gvDataExport.FocusedRowHandle < 0 Then Exit Sub
+        OpenDataExport(frmDataExportEntry.OpenMode.EditEntry, CInt(gvDataExport.GetFocusedRowCellValue("JOBID")))
+    End Sub
+
+    Private Sub OpenDataExport(ByVal mode As frmDataExportEntry.OpenMode, ByVal jobId As Integer)
+        Try
+            Using f As New frmDataExportEntry(mode, jobId)
+                f.ShowDialog(Me)
+            End Using
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+        FillDataExport()
+    End Sub
+
+    ''' <summary>The source as the export dialog shows it: the vault root or the folder's path.</summary>
+    Private Sub gvDataExport_CustomColumnDisplayText(sender As Object, e As DevExpress.XtraGrid.Views.Base.CustomColumnDisplayTextEventArgs) Handles gvDataExport.CustomColumnDisplayText
+        If e.Column.FieldName <> "SOURCE" OrElse e.Value Is Nothing OrElse e.Value Is DBNull.Value Then Exit Sub
+        e.DisplayText = If(e.Value.ToString = "DV", openVaultMainNodeName, openVaultMainNodeName & "\" & GetPath(e.Value.ToString, "N").Split(Chr(62))(1))
+    End Sub
+
+    ''' <summary>The focused job's daily task (again), or its removal; the task is named as the export dialog names it.</summary>
+    Private Sub cmdSetExpSchedule_Click(sender As Object, e As EventArgs) Handles cmdSetExpSchedule.Click, cmdDeleteExpSchedule.Click
+        Try
+            If gvDataExport.FocusedRowHandle < 0 Then Exit Sub
+            Dim task As String = DataExportJobPrefix & gvDataExport.GetFocusedRowCellValue("JOBNAME").ToString.Trim
+            Using ts As New TaskService
+                If ts.GetTask(task) IsNot Nothing Then ts.RootFolder.DeleteTask(task, True)
+            End Using
+            If sender Is cmdSetExpSchedule Then CreateDataExportDailyTrigger(CInt(gvDataExport.GetFocusedRowCellValue("JOBID")), task)
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>Runs the focused job now, as its task does.</summary>
+    Private Sub cmdExport_Click(sender As Object, e As EventArgs) Handles cmdExport.Click
+        Try
+            If gvDataExport.FocusedRowHandle < 0 Then Exit Sub
+            Process.Start(Application.StartupPath & "\dvExport.exe", gvDataExport.GetFocusedRowCellValue("JOBID").ToString)
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub cmdExportLocation_Click(sender As Object, e As EventArgs) Handles cmdExportLocation.Click, cmdScheExpLocation.Click
+        Using f As New FolderBrowserDialog
+            If f.ShowDialog = DialogResult.OK Then
+                If sender Is cmdExportLocation Then txtExportLocation.Text = f.SelectedPath Else txtScheExport.Text = f.SelectedPath
+            End If
+        End Using
+    End Sub
+
+    Private Sub btnOpenTaskSchd_Click(sender As Object, e As EventArgs) Handles btnOpenTaskSchd.Click
+        Try
+            Process.Start("taskschd.msc")
         Catch ex As Exception
             WriteLogServer(ex.ToString)
             If Show_Error Then MessageBox.Show(ex.ToString)
@@ -804,6 +938,71 @@ Partial Public Class frmServer
         End Try
     End Sub
 
+    Private Sub btnnewcertificate_Click(sender As Object, e As EventArgs) Handles btnnewcertificate.Click, btnAddUserCert.Click
+        Try
+            Using f As New frmAddDigCert
+                f.ShowDialog(Me)
+            End Using
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+        FillCertificates(True)
+        FillDigitalCertificate()
+    End Sub
+
+    ''' <summary>Revokes the ticked certificates (STATUS 2), as frmCertificateConfig does.</summary>
+    Private Sub btnRevokeCert_Click(sender As Object, e As EventArgs) Handles btnRevokeCert.Click
+        Try
+            Dim rows As DataRow() = CType(gdDigCert_Current.DataSource, DataTable).Select("SELECT=True")
+            If rows.Length = 0 OrElse XtraMessageBox.Show(Message("SG12"), strDVTitleServer, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then Exit Sub
+            For Each dr As DataRow In rows
+                objDB.cmdExecuteNonQuery("UPDATE CERTIFICATES SET STATUS=2 WHERE CRID=@CRID", New ArrayList From {"CRID"}, New ArrayList From {dr("CRID")})
+            Next
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+        FillCertificates(True)
+        FillDigitalCertificate()
+    End Sub
+
+    Private Sub rephypDigCert_Click(sender As Object, e As EventArgs) Handles rephypDigCert.Click
+        ShowCertificate(gvDigCert_Current.GetFocusedRowCellValue("CRTFILE"))
+    End Sub
+
+    Private Sub hypViewCert_Click(sender As Object, e As EventArgs) Handles hypViewCert.Click
+        ShowCertificate(objDB.cmdExecuteScalar("SELECT CRTFILE FROM CERTIFICATES WHERE USERID='UR0000' AND STATUS=0", True))
+    End Sub
+
+    Private Sub ShowCertificate(ByVal crt As Object)
+        Try
+            If TypeOf crt Is Byte() Then X509Certificates.X509Certificate2UI.DisplayCertificate(New X509Certificates.X509Certificate2(CType(crt, Byte())))
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>Installs the company's certificates from DVCERTS, as setup does.</summary>
+    Private Sub hypAddcompca_OpenLink(sender As Object, e As DevExpress.XtraEditors.Controls.OpenLinkEventArgs) Handles hypAddcompca.OpenLink
+        e.Handled = True
+        InstallCerts(False)
+        FillDigitalCertificate()
+    End Sub
+
+    ''' <summary>Saves the root certificate of DVCERTS where the user chooses.</summary>
+    Private Sub btnGetRootCA_Click(sender As Object, e As EventArgs) Handles btnGetRootCA.Click
+        Try
+            Using f As New SaveFileDialog With {.FileName = "ca.crt", .Filter = "*.crt|*.crt"}
+                If f.ShowDialog = DialogResult.OK Then File.Copy(Application.StartupPath & "\DVCERTS\ca.crt", f.FileName, True)
+            End Using
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
     ''' <summary>
     ''' The company certificate authority (the valid UR0000 row that signs the users' certificates) and
     ''' how many valid user certificates there are, on the Digital Signatures page.
@@ -834,6 +1033,45 @@ Partial Public Class frmServer
             WriteLogServer(ex.ToString)
             If Show_Error Then MessageBox.Show(ex.ToString)
         End Try
+    End Sub
+
+    Private Sub btnAddEForm_Click(sender As Object, e As EventArgs) Handles btnAddEForm.Click
+        OpenEForm(frmEForms.OpenMode.NewMode, "")
+    End Sub
+
+    Private Sub btnEditEForm_Click(sender As Object, e As EventArgs) Handles btnEditEForm.Click, gvEForms.DoubleClick
+        If gvEForms.FocusedRowHandle < 0 Then Exit Sub
+        OpenEForm(frmEForms.OpenMode.EditMode, gvEForms.GetFocusedRowCellValue("FORMID").ToString)
+    End Sub
+
+    Private Sub OpenEForm(ByVal mode As frmEForms.OpenMode, ByVal formId As String)
+        Try
+            Using f As New frmEForms(mode, formId)
+                f.ShowDialog(Me)
+            End Using
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+        FillEForms()
+    End Sub
+
+    Private Sub btnDeleteEForm_Click(sender As Object, e As EventArgs) Handles btnDeleteEForm.Click
+        Try
+            If gvEForms.FocusedRowHandle < 0 Then Exit Sub
+            If XtraMessageBox.Show(Message("EF1"), strDVTitleServer, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then Exit Sub
+            objDB.cmdExecuteNonQuery("DELETE FROM EFORM_VERSIONS WHERE FORMID=@FORMID; DELETE FROM EFORM_MASTER WHERE FORMID=@FORMID",
+                                     New ArrayList From {"FORMID"}, New ArrayList From {gvEForms.GetFocusedRowCellValue("FORMID").ToString})
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+        FillEForms()
+    End Sub
+
+    Private Sub gvEForms_MouseUp(sender As Object, e As MouseEventArgs) Handles gvEForms.MouseUp
+        btnEditEForm.Enabled = gvEForms.FocusedRowHandle >= 0
+        btnDeleteEForm.Enabled = btnEditEForm.Enabled
     End Sub
 
     ''' <summary>The document types the SQL Server full-text search has filters for.</summary>
