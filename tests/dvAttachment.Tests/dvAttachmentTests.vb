@@ -99,4 +99,32 @@ Public Class dvAttachmentTests
         Assert.Equal("UR0001", c.GetItemList)
         c.ParentForm.Dispose()
     End Sub
+
+    ' Outside a user-triggered instance, ticking the initiator role in the picker's grid is refused (M11).
+    <Fact>
+    Public Sub InitiatorRoleIsRefusedWhenNoUserTriggered()
+        Dim c As Attachment = Users()
+        c.ShowWorkflowUser = True
+        c.ShowOnlyInitiator = True
+        Dim flg As Object = Nothing
+        Using b As New Boxes
+            b.On(Of frmSelectUser)(Sub(f)
+                                       Dim gd As GridControl = Boxes.Find(Of GridControl)(f, "gdUser")
+                                       Dim gv As GridView = CType(gd.MainView, GridView)
+                                       Dim d As DataGridView = gd.Controls.OfType(Of DataGridView)().First()
+                                       Dim row As Integer = Enumerable.Range(0, gv.RowCount).First(Function(i) CStr(gv.GetRowCellValue(i, "ATTACHMENTID")) = "WR0005")
+                                       gv.FocusedRowHandle = row
+                                       d.CurrentCell = d.Rows(row).Cells.Cast(Of DataGridViewCell).First(Function(x) TypeOf x Is DataGridViewCheckBoxCell)
+                                       ' a click on the check box, as the grid gets it
+                                       GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(d, {New DataGridViewCellEventArgs(d.CurrentCell.ColumnIndex, row)})
+                                       flg = gv.GetRowCellValue(row, "FLG")
+                                       Boxes.Find(Of SimpleButton)(f, "btnOk").PerformClick()
+                                   End Sub)
+            Boxes.Find(Of HyperLinkEdit)(c, "lnkAddDoc").ShowBrowser()
+            Assert.Equal({Boxes.Res("M11")}, b.Texts)
+        End Using
+        Assert.False(CBool(flg))
+        Assert.Equal("", c.GetItemList)
+        c.ParentForm.Dispose()
+    End Sub
 End Class

@@ -349,13 +349,14 @@ namespace DevExpress.XtraGrid.Views.Base
                 if (GridControl?.MainViewCore != this || d.CurrentCell == null) return;
                 var col = Columns.ForDgv(d.Columns[d.CurrentCell.ColumnIndex]);
                 CellValueChanging?.Invoke(this, new CellValueChangedEventArgs(d.CurrentCell.RowIndex, col, d.CurrentCell.EditedFormattedValue));
-                if (d.CurrentCell is DataGridViewCheckBoxCell) d.CommitEdit(DataGridViewDataErrorContexts.Commit);
+                if (d.CurrentCell is DataGridViewCheckBoxCell && d.IsCurrentCellDirty && CheckChangeAllowed(d, col)) d.CommitEdit(DataGridViewDataErrorContexts.Commit);
             };
             d.CellContentClick += (s, e) =>
             {
                 if (GridControl?.MainViewCore != this || e.RowIndex < 0 || e.ColumnIndex < 0 || !(d.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn) || d.Columns[e.ColumnIndex].ReadOnly) return;
-                if (d.IsCurrentCellDirty) d.CommitEdit(DataGridViewDataErrorContexts.Commit);
                 var col = Columns.ForDgv(d.Columns[e.ColumnIndex]);
+                if (d.CurrentCell != null && !Equals(d.CurrentCell.FormattedValue, d.CurrentCell.EditedFormattedValue) && !CheckChangeAllowed(d, col)) return;
+                if (d.IsCurrentCellDirty) d.CommitEdit(DataGridViewDataErrorContexts.Commit);
                 if (EditorFor(e.RowIndex, col, true) is RepositoryItemCheckEdit ce)
                 {
                     var ed = ce.CreateEditor(); ed.EditValue = d.Rows[e.RowIndex].Cells[e.ColumnIndex].Value; editor = ed;
@@ -392,6 +393,16 @@ namespace DevExpress.XtraGrid.Views.Base
             };
         }
         internal virtual void FormatCell(int h, GridColumn col, DataGridViewCellStyle style, object value) { }
+        // A tick of a check box column goes first to its editor's EditValueChanging; a cancelled change leaves the cell as it was.
+        bool CheckChangeAllowed(DataGridView d, GridColumn col)
+        {
+            if (!(EditorFor(d.CurrentCell.RowIndex, col, true) is RepositoryItemCheckEdit ce)) return true;
+            var ch = new DevExpress.XtraEditors.Controls.ChangingEventArgs(d.CurrentCell.Value, d.CurrentCell.EditedFormattedValue);
+            ce.RaiseEditValueChanging(ce.CreateEditor(), ch);
+            if (!ch.Cancel) return true;
+            d.CancelEdit(); d.RefreshEdit();
+            return false;
+        }
         internal override void Detach() { }
     }
 
