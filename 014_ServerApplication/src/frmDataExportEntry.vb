@@ -27,7 +27,7 @@ Public Class frmDataExportEntry
         ' This call is required by the designer.
         InitializeComponent()
 
-        OpMode = opmode
+        Me.OpMode = opmode
         objExp.JOBID = JOBID
         ' Add any initialization after the InitializeComponent() call.
 
