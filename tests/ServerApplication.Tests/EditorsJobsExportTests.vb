@@ -14,9 +14,12 @@ Public Class EditorsJobsExportTests
     Private Shared ReadOnly Tasks As String = Path.Combine(Path.GetTempPath(), "dvsb-tasks-" & Guid.NewGuid.ToString("N"))
 
     Public Sub New(fx As SqlServerFixture)
+        ' StartTests makes the database anew: no pooled connection of the old one is taken again
+        SqlConnection.ClearAllPools()
         MainModule.GetField("connectionString").SetValue(Nothing, SqlServerFixture.ConnectionString)
         MainModule.GetField("objDB").SetValue(Nothing, New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString))
         MainModule.GetField("strUserId").SetValue(Nothing, "UR0001")
+        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
         GalbeRio.ModMain.show_error = False
         Environment.SetEnvironmentVariable("TASKSCHEDULER_STANDIN_DIR", Tasks)
         ' the settings the main window reads as it is made
