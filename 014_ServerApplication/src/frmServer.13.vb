@@ -951,7 +951,7 @@ Partial Public Class frmServer
         FillDigitalCertificate()
     End Sub
 
-    ''' <summary>Revokes the ticked certificates (STATUS 2), as frmCertificateConfig does.</summary>
+    ''' <summary>Marks the ticked certificates revoked (STATUS 2), as frmCertificateConfig's revoke does in the database.</summary>
     Private Sub btnRevokeCert_Click(sender As Object, e As EventArgs) Handles btnRevokeCert.Click
         Try
             Dim rows As DataRow() = CType(gdDigCert_Current.DataSource, DataTable).Select("SELECT=True")
