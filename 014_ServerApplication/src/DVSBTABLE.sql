@@ -1450,3 +1450,17 @@ ALTER TABLE FOLDERSTRUCTURE ADD AUDITINHERIT BIT NOT NULL DEFAULT 1
 GO
 ALTER TABLE FOLDERSTRUCTURE ADD SELFDELETEFLAG CHAR(1) NULL
 GO
+
+-- ==== 046 WFEmailService (background jobs) ====
+-- The index values a watch folder gives the files it imports (the Watch Folders tab's index grid).
+CREATE TABLE WATCHFOLDERPROPERTIES (
+    WFID INT NOT NULL,
+    PROPERTYID VARCHAR(6) NOT NULL,
+    PROPERTYVALUE NVARCHAR(MAX) NULL
+)
+GO
+-- A workflow step's overdue notice sent; its documents exported (the export action of the transition into it).
+ALTER TABLE WFINSTANCEDETAILS ADD OVERDUESENT BIT NOT NULL DEFAULT 0
+GO
+ALTER TABLE WFINSTANCEDETAILS ADD EXPORTED BIT NOT NULL DEFAULT 0
+GO

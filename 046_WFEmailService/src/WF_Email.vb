@@ -408,7 +408,7 @@ Public Class WF_Email
     ''' </summary>
     ''' <remarks></remarks>
 
-    Private Sub CallWatchfolderThread()
+    Private Sub CallWatchfolderThread(ByVal state As Object)
         If blnWatchFolder = True Then
             Try
                 blnWatchFolder = False
