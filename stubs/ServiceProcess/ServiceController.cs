@@ -1,5 +1,10 @@
-// Stand-in for the Windows service controller (System.ServiceProcess.ServiceController), which Mono lacks: the suite's services, their state read from their stand-in's port, start/stop refused as no service manager runs here.
+// Stand-in for the Windows service controller (System.ServiceProcess.ServiceController), which Mono lacks: the suite's
+// services run their built programs under Debian's mono-service (a lock file in $TMPDIR/melranex-services holds the
+// pid), the file server's stand-in as a plain program; SQL Server's state is read from its stand-in's port and its
+// start and stop are refused.
 using System.ComponentModel;
+using System.Diagnostics;
+using System.IO;
 using System.Net.Sockets;
 using System.Threading;
 using Microsoft.Win32;
@@ -28,16 +33,34 @@ namespace System.ServiceProcess
 
         public void Refresh() { status = null; }
 
+        // Runs the service's program: under mono-service in its own folder, or the file server's stand-in with mono.
         public void Start()
         {
-            Query();
-            throw new InvalidOperationException("Cannot start service " + ServiceName() + " on computer '.'.");
+            if (Query() != ServiceControllerStatus.Stopped)
+                throw new InvalidOperationException("An instance of the service is already running.");
+            string s = ServiceName(), exe = Program(s);
+            if (exe == null)
+                throw new InvalidOperationException("Cannot start service " + s + " on computer '.'.",
+                    new Win32Exception(2, "The system cannot find the file specified"));
+            Directory.CreateDirectory(LockDir);
+            File.Delete(LockFile(s));
+            var psi = s == "MelranexFileServer"
+                ? new ProcessStartInfo("mono", "\"" + exe + "\"")
+                : new ProcessStartInfo("mono-service", "-l:\"" + LockFile(s) + "\" -d:\"" + Path.GetDirectoryName(exe) + "\" \"" + exe + "\"");
+            psi.UseShellExecute = false;
+            psi.WorkingDirectory = Path.GetDirectoryName(exe);
+            using (Process p = Process.Start(psi))
+                if (s == "MelranexFileServer") File.WriteAllText(LockFile(s), p.Id + Environment.NewLine);
         }
 
+        // Ends the service's program with SIGTERM (mono-service then calls the service's OnStop).
         public void Stop()
         {
-            Query();
-            throw new InvalidOperationException("Cannot stop " + ServiceName() + " service on computer '.'.");
+            string s = ServiceName();
+            int pid = Query() == ServiceControllerStatus.Running ? Pid(s) : 0;
+            if (pid == 0) throw new InvalidOperationException("Cannot stop " + s + " service on computer '.'.");
+            using (Process kill = Process.Start(new ProcessStartInfo("kill", "-TERM " + pid) { UseShellExecute = false }))
+                kill.WaitForExit();
         }
 
         public void WaitForStatus(ServiceControllerStatus desiredStatus) { WaitForStatus(desiredStatus, TimeSpan.MaxValue); }
@@ -67,18 +90,56 @@ namespace System.ServiceProcess
             return null;
         }
 
-        // Running when the service's stand-in accepts a connection on 127.0.0.1, else Stopped; services without a stand-in are Stopped.
+        // The suite's services: Running while the program whose pid their lock file holds runs (the file server also
+        // when its stand-in answers on port 3831); SQL Server when its stand-in accepts a connection on 127.0.0.1.
         ServiceControllerStatus Query()
         {
             string s = ServiceName();
             if (s == null)
                 throw new InvalidOperationException("Service " + name + " was not found on computer '.'.",
                     new Win32Exception(1060, "The specified service does not exist as an installed service"));
-            int port;
-            if (s == "MelranexFileServer") port = 3831;
-            else if (s.StartsWith("MSSQL$", StringComparison.OrdinalIgnoreCase)) port = SqlPort();
-            else return ServiceControllerStatus.Stopped;
-            return Accepts(port) ? ServiceControllerStatus.Running : ServiceControllerStatus.Stopped;
+            if (s.StartsWith("MSSQL$", StringComparison.OrdinalIgnoreCase))
+                return Accepts(SqlPort()) ? ServiceControllerStatus.Running : ServiceControllerStatus.Stopped;
+            if (Pid(s) != 0 || s == "MelranexFileServer" && Accepts(3831)) return ServiceControllerStatus.Running;
+            return ServiceControllerStatus.Stopped;
+        }
+
+        static string LockDir => Path.Combine(Path.GetTempPath(), "melranex-services");
+        static string LockFile(string service) => Path.Combine(LockDir, service + ".lock");
+
+        // The pid in the service's lock file when that process still runs, else 0.
+        static int Pid(string service)
+        {
+            try
+            {
+                int pid = int.Parse(File.ReadAllText(LockFile(service)).Trim());
+                return Directory.Exists("/proc/" + pid) ? pid : 0;
+            }
+            catch (Exception) { return 0; }
+        }
+
+        // The built program of a service (as 014's setup installs them), found from the suite's root folder up from
+        // this assembly; null when it is not built.
+        static string Program(string service)
+        {
+            string rel;
+            switch (service)
+            {
+                case "MelranexAlerts": rel = "002_EmailAlertService/src/bin/{0}/net48/dvAlerts.exe"; break;
+                case "MelranexJobs": rel = "046_WFEmailService/src/bin/{0}/net48/dvJbs.exe"; break;
+                case "MelranexEmailCapture": rel = "047_EmailCaptureService/src/bin/{0}/net48/dvemlcap.exe"; break;
+                case "MelranexOCRSB": rel = "042_ValreZa/src/bin/{0}/net48/dvOCRSB.exe"; break;
+                case "MelranexFileServer": rel = "stubs/FileServer/bin/{0}/net48/FileServer.exe"; break;
+                default: return null;
+            }
+            for (string dir = Path.GetDirectoryName(typeof(ServiceController).Assembly.Location); dir != null; dir = Path.GetDirectoryName(dir))
+                if (Directory.Exists(Path.Combine(dir, "stubs", "ServiceProcess")))
+                {
+                    foreach (string cfg in new[] { "Debug", "Release" })
+                        if (File.Exists(Path.Combine(dir, string.Format(rel, cfg)))) return Path.Combine(dir, string.Format(rel, cfg));
+                    return null;
+                }
+            return null;
         }
 
         // Port of HKLM\Software\Melranex\DVSB\Server SQLInstanceName ("host,port"); SQL Server's 1433 when none is given.

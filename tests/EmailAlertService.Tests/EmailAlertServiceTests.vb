@@ -28,6 +28,15 @@ End Class
 ''' <summary>The alert service's timer jobs, one pass each, as its timers call them.</summary>
 <Collection("db")>
 Public Class EmailAlertServiceTests
+    Private ReadOnly fixture As SqlServerFixture
+
+    Public Sub New(ByVal fixture As SqlServerFixture)
+        Me.fixture = fixture
+    End Sub
+
+    Private Shared Function Res(ByVal name As String) As String
+        Return New Resources.ResourceManager("EmailAlertService.Resources", GetType(Email).Assembly).GetString(name)
+    End Function
     Private Shared Function ArrivedWith(ByVal text As String) As Boolean
         Dim deadline As Date = Now.AddSeconds(5)
         Do
@@ -80,6 +89,24 @@ Public Class EmailAlertServiceTests
         End Using
         Assert.Equal(0, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM SHARED_SPACE WHERE SHAREDSPACEID='SS00000091'")))
         Assert.Equal(1, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM SHARED_SPACE WHERE SHAREDSPACEID='SS00000092'")))
+    End Sub
+
+    <Fact>
+    Public Sub StoppedOcrServiceIsMailedOnce()
+        ' OnStart's state: the database ping's connection, the registry's alert switch; no OCR licence keys.
+        Dim m As Type = GetType(Email).Assembly.GetType("EmailAlertService.mainMod")
+        m.GetField("sqlcon").SetValue(Nothing, New SqlConnection(SqlServerFixture.ConnectionString))
+        m.GetField("blnOCRservice").SetValue(Nothing, False)
+        fixture.SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\DVSB\Server", "SendServiceAlert", "TRUE")
+        SqlServerFixture.Scalar("UPDATE SERVERSETTINGS SET TAGVAL='True' WHERE TAGNAME='SERVICEDOWN'")
+        For i As Integer = 1 To 2
+            Using alert As New EmailAlert
+                alert.ServiceDown_TimerCallBack()
+            End Using
+        Next
+        Dim body As String = Res("DVOCR_Service")
+        Assert.True(ArrivedWith(Res("ServiceFail_Subject")))
+        Assert.Equal(1, SqlServerFixture.Mail.Received().Count(Function(x) x.Contains(body)))
     End Sub
 
     <Fact>
