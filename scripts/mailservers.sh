@@ -37,6 +37,7 @@ disable_plaintext_auth = no
 auth_mechanisms = plain login
 default_login_user = $owner
 default_internal_user = $owner
+default_internal_group = $(id -gn $owner)
 passdb {
   driver = passwd-file
   args = scheme=PLAIN username_format=%n $data/users
