@@ -139,13 +139,14 @@ Module main_module
                                     ' "2020\a.pdf". IndexOf finds the first occurrence of the
                                     ' name.
                                     targetpathRelative = paths(1).Substring(paths(1).ToString.IndexOf(sourceName) + Len(sourceName) + 1)
-                                    ' The same cut applies to the ID path, so its last segment
-                                    ' without extension is the file ID passed to DownloadFile.
+                                    ' The same cut applies to the ID path; its last segment (after
+                                    ' either separator) is the file ID passed to DownloadFile.
                                     sourcepathRelative = paths(0).Substring(paths(0).ToString.IndexOf(source) + Len(source) + 1)
                                 Else
                                     targetpathRelative = paths(1)
                                     sourcepathRelative = paths(0)
                                 End If
+                                sourcepathRelative = sourcepathRelative.Split("\"c, "/"c).Last
                                 DownloadFile(exportLocation & targetpathRelative, Path.GetFileNameWithoutExtension(sourcepathRelative), True, False)
                                 Dim FilePath As String = exportLocation & targetpathRelative
                                 ' File times are copied from the database so the export keeps the
