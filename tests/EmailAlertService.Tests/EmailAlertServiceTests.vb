@@ -7,6 +7,7 @@ Partial Public NotInheritable Class SqlServerFixture
     Private Sub Seed(ByVal c As SqlConnection)
         RunScript(c, "DEFAULTEFORMS.sql")
         Exec(c, "INSERT INTO USERMASTER (USERID,USERNAME,FULLNAME,DELFLAG,ACTIVE,EMAIL) VALUES ('UR0101','jane','Jane Doe','1',1,'jane@corp.example')")
+        Exec(c, "INSERT INTO USERMASTER (USERID,USERNAME,DELFLAG,ACTIVE,EMAIL,TASKEMAILALERT) VALUES ('UR0102','bob','1',1,'bob@corp.example','TT'),('UR0103','ann','1',1,'ann@corp.example','FT')")
     End Sub
 
     Private Sub Started()
@@ -122,5 +123,51 @@ Public Class EmailAlertServiceTests
             SqlServerFixture.Scalar("UPDATE SERVERSETTINGS SET TAGVAL='True' WHERE TAGNAME='ENABLEEMAILALERT'")
             SqlServerFixture.Scalar("DELETE FROM EMAILALERTQUEUE WHERE EMAILSUBJECT='Held back'")
         End Try
+    End Sub
+
+    ' A task's reminder (023's task pages) falls due within the check interval: both owner and assignee of a routed
+    ' task are mailed once; a reminder not yet due, and the tasks of an owner who takes no task mails, stay unsent.
+    <Fact>
+    Public Sub DueTaskReminderIsMailedToOwnerAndAssigneeOnce()
+        Dim due As Date = Now.AddMinutes(-1)
+        SqlServerFixture.Scalar("INSERT INTO TASKROUTING (TASKID,TASKTITLE,DUEDATE,REMINDERDATE,REMINDERTIME,OWNERID,USERID) VALUES ('TR00000001','Sign the lease',@p0,@p1,@p2,'UR0101','UR0102')",
+            Today.AddDays(2), due.Date, due.ToString("HH:mm"))
+        SqlServerFixture.Scalar("INSERT INTO TASK (TASKID,TASKTITLE,DUEDATE,REMINDERDATE,REMINDERTIME,OWNERID) VALUES ('TK00000001','Later',@p0,@p1,@p2,'UR0101'),('TK00000002','Muted',@p0,@p3,@p4,'UR0103')",
+            Today.AddDays(2), Today.AddDays(1), "09:00", due.Date, due.ToString("HH:mm"))
+        For i As Integer = 1 To 2
+            Using alert As New EmailAlert
+                alert.tmrEmail_TimerCallBack()
+            End Using
+        Next
+        Dim subject As String = Res("TaskReminder") & " - Sign the lease"
+        Assert.True(ArrivedWith("bob@corp.example"))
+        Dim mails = SqlServerFixture.Mail.Received().Where(Function(m) m.Contains(subject)).ToList
+        Assert.Equal(2, mails.Count)
+        Assert.Contains(mails, Function(m) m.Contains("To: jane@corp.example"))
+        Assert.True(CBool(SqlServerFixture.Scalar("SELECT EMAILALERTFLG FROM TASKROUTING WHERE TASKID='TR00000001'")))
+        Assert.Equal(0, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM TASK WHERE EMAILALERTFLG=1")))
+        Assert.DoesNotContain(SqlServerFixture.Mail.Received(), Function(m) m.Contains("Muted") OrElse m.Contains(" - Later"))
+    End Sub
+
+    ' Records checked out (023's records pages) with a mail reminder: the user or outside person they are out to is
+    ' mailed them in one list, under the soonest due date; a record without a reminder or already back is left out.
+    <Fact>
+    Public Sub DueCheckedOutRecordsAreListedToTheirHolder()
+        SqlServerFixture.Scalar("INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME,FOLDERHEADER) VALUES ('FD00000071','Deeds','0')")
+        SqlServerFixture.Scalar("INSERT INTO CONTAINER (FILEID,FILENAME,FOLDERID) VALUES ('FL00000071','plot-4.pdf','FD00000071'),('FL00000072','plot-5.pdf','FD00000071'),('FL00000073','plot-6.pdf','FD00000071')")
+        SqlServerFixture.Scalar("INSERT INTO RTNCOUSERLIST (COUSERID,COUSERNAME,COUSEREMAIL) VALUES ('CO00000001','Surveyor','survey@land.example')")
+        SqlServerFixture.Scalar("INSERT INTO RTNCHECKINOUTRECORD (FILEID,CHECKOUTTO,RECORDDUEDATE,CHECKINDATE,EMAILREMINDER) VALUES ('FL00000071','CO00000001',@p0,NULL,1),('FL00000072','CO00000001',@p1,NULL,0),('FL00000073','CO00000001',@p0,@p0,1)",
+            Today.AddDays(-1), Today.AddDays(3))
+        Using alert As New EmailAlert
+            alert.tmrEmail_TimerCallBack()
+        End Using
+        Assert.True(ArrivedWith("survey@land.example"))
+        Dim mail As String = SqlServerFixture.Mail.Received().First(Function(m) m.Contains("survey@land.example"))
+        Assert.Contains("Deeds\plot-4.pdf", mail)
+        Assert.Contains("Records due on " & Today.AddDays(-1).ToShortDateString, mail)
+        Assert.DoesNotContain("plot-5", mail)
+        Assert.DoesNotContain("plot-6", mail)
+        Assert.True(CBool(SqlServerFixture.Scalar("SELECT EMAILALERTFLG FROM RTNCHECKINOUTRECORD WHERE FILEID='FL00000071'")))
+        Assert.False(CBool(SqlServerFixture.Scalar("SELECT EMAILALERTFLG FROM RTNCHECKINOUTRECORD WHERE FILEID='FL00000072'")))
     End Sub
 End Class
