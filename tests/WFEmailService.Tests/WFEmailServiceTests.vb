@@ -124,6 +124,42 @@ Public Class WFEmailServiceTests
         Assert.Equal(0, Count("SELECT COUNT(*) FROM WFINSTANCEMASTER WHERE INSTANCEID=23 AND CANCELLED=1"))
     End Sub
 
+    ' A step moving on by its document's index (AUTOTRANSFLG 1): a total above the limit takes the step's transition,
+    ' one below takes its else transition.
+    <Fact>
+    Public Sub StepMovesOnByItsDocumentsIndexOrElse()
+        SqlServerFixture.Scalar("INSERT INTO WFSTEPS (STEPID,WFID,STEPNAME) VALUES ('ST89','WF00000001','Board'),('ST88','WF00000001','Pay')")
+        SqlServerFixture.Scalar("INSERT INTO WFSTEPTRANSITIONS (TRANSID,STEPID,ACTIONNAME,MOVESTOSTEP) VALUES ('TR81','ST81','Large','ST89'),('TR82','ST82','Large','ST89'),('TR80','ST82','Small','ST88')")
+        SqlServerFixture.Scalar("INSERT INTO FILEPROPERTIES (FILEID,PROPERTYID,PROPERTYVALUE) VALUES ('FL00000981','PP0001','1500'),('FL00000982','PP0001','500')")
+        For Each n As Integer In {81, 82}
+            AddInstance(n, Now, Now.AddDays(1), "ENABLEAUTOTRANSITION=1, AUTOTRANSFLG=1, AUTOTRANSINDEXES='PP0001', AUTOTRANSINDEXVAL='1000', AUTOTRANSINDEXCONDITION=1, AUTOTRANSTO=@p0, AUTOTRANSELSE=@p1", "TR" & n, If(n = 82, "TR80", ""))
+            SqlServerFixture.Scalar("UPDATE WFINSTANCEMASTER SET DOCIDS=@p0 WHERE INSTANCEID=@p1", "FL00000" & (900 + n), n)
+        Next
+        Using job As New WFEmail
+            job.tmrAutoWFAction_TimerCallBack()
+        End Using
+        Assert.Equal("ST89", SqlServerFixture.Scalar("SELECT CURRENTSTEP FROM WFINSTANCEMASTER WHERE INSTANCEID=81"))
+        Assert.Equal("ST88", SqlServerFixture.Scalar("SELECT CURRENTSTEP FROM WFINSTANCEMASTER WHERE INSTANCEID=82"))
+    End Sub
+
+    ' A step waiting for a signature (AUTOTRANSFLG 2) moves on once its document is signed after the step began; an
+    ' older signature does not count.
+    <Fact>
+    Public Sub StepMovesOnOnceItsDocumentIsSigned()
+        SqlServerFixture.Scalar("INSERT INTO WFSTEPS (STEPID,WFID,STEPNAME) VALUES ('ST97','WF00000001','Filed')")
+        SqlServerFixture.Scalar("INSERT INTO WFSTEPTRANSITIONS (TRANSID,STEPID,ACTIONNAME,MOVESTOSTEP) VALUES ('TR91','ST91','Signed','ST97'),('TR92','ST92','Signed','ST97')")
+        SqlServerFixture.Scalar("INSERT INTO SIGNATURE_LOG (FILEID,USERID,SIGN_TIME) VALUES ('FL00000991','UR0101',@p0),('FL00000992','UR0101',@p1)", Now.AddHours(-1), Now.AddDays(-3))
+        For Each n As Integer In {91, 92}
+            AddInstance(n, Now.AddDays(-2), Now.AddDays(1), "ENABLEAUTOTRANSITION=1, AUTOTRANSFLG=2, AUTOTRANSMODE=0, AUTOTRANSTO=@p0", "TR" & n)
+            SqlServerFixture.Scalar("UPDATE WFINSTANCEMASTER SET DOCIDS=@p0 WHERE INSTANCEID=@p1", "FL00000" & (900 + n), n)
+        Next
+        Using job As New WFEmail
+            job.tmrAutoWFAction_TimerCallBack()
+        End Using
+        Assert.Equal("ST97", SqlServerFixture.Scalar("SELECT CURRENTSTEP FROM WFINSTANCEMASTER WHERE INSTANCEID=91"))
+        Assert.Equal("ST92", SqlServerFixture.Scalar("SELECT CURRENTSTEP FROM WFINSTANCEMASTER WHERE INSTANCEID=92"))
+    End Sub
+
     <Fact>
     Public Sub TransitionWithExportWritesTheDocumentsOnce()
         Dim target As String = Path.Combine(SqlServerFixture.Watch, "export")
