@@ -1453,7 +1453,7 @@ GO
 
 -- ==== 046 WFEmailService (background jobs) ====
 -- The index values a watch folder gives the files it imports (the Watch Folders tab's index grid).
-CREATE TABLE WATCHFOLDERPROPERTIES (
+CREATE TABLE WATCHFOLDERPROPERTY (
     WFID INT NOT NULL,
     PROPERTYID VARCHAR(6) NOT NULL,
     PROPERTYVALUE NVARCHAR(MAX) NULL
@@ -1539,4 +1539,20 @@ GO
 INSERT INTO EMAILTEMPLATE (TEMPLATETYPE, FROMNAME, FROMEMAIL, EMAILSUBJECT, EMAILBODY) VALUES (1, 'Melranex', NULL,
     'Records due on <DUE_DATE>',
     '&lt;USER_NAME&gt;,<BR></BR><BR></BR>These records checked out to you are due on &lt;DUE_DATE&gt;:&lt;RECORDS_LIST&gt;')
+GO
+
+-- ==== 046 WFEmailService: the advanced import of watch folders (014's watch folder wizard) ====
+-- The users and groups a watch folder's files are for.
+CREATE TABLE WATCHFOLDERSECURITY (
+    WFID INT NOT NULL,
+    USERID CHAR(6) NOT NULL
+)
+GO
+-- The index file fields (CAPTUREDINDEX, a date in FORMAT) that give an index (PROPERTYID) to the files imported.
+CREATE TABLE WATCHFOLDERPROP_MAPPING (
+    WFID INT NOT NULL,
+    PROPERTYID VARCHAR(6) NOT NULL,
+    CAPTUREDINDEX NVARCHAR(255) NULL,
+    FORMAT NVARCHAR(50) NULL
+)
 GO

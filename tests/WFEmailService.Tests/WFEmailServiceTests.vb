@@ -88,6 +88,70 @@ Public Class WFEmailServiceTests
         Assert.Equal(0, Count("SELECT COUNT(*) FROM CONTAINER WHERE FILENAME='late.pdf'"))
     End Sub
 
+    ''' <summary>An advanced-import watch folder as the wizard's advanced Finish saves it (index files read as CSV).</summary>
+    Private Shared Function AddAdvancedFolder(ByVal path As String, ByVal names As String(), ByVal values As Object()) As Integer
+        Using db As New clsSQLDBOperation(cs)
+            db.OpenConnection()
+            Dim n As New ArrayList From {"FNAME", "FPATH", "LOC_OR_GLOBAL", "CHECKMINUTES", "INCLUDESUBFOL", "DELETEFROMSOURCE", "LOCATION", "PROFILEID", "ADVANCEDIMPORT",
+                "SAMPLEINDEXFILENAME", "SAMPLEINDEXFILE", "INDEXFILEFORMAT", "FILENAMEFIELD", "DV_PROPID", "CAPTUREDINDEX", "FORMAT"}
+            Dim v As New ArrayList From {"Scans " & path, path, True, 0, True, True, "FD00000001", "PR0001", True,
+                "sample.csv", Text.Encoding.ASCII.GetBytes("File,Supplier,Dated"), "CSV", "File", "PP0001♠PP0002♠", "Supplier♠Dated♠", "♠dd.MM.yyyy♠"}
+            n.AddRange(names)
+            v.AddRange(values)
+            db.storeProcedureNonQuery("NEWWATCHFOLDER", n, v)
+        End Using
+        Return Count("SELECT MAX(WFID) FROM WATCHFOLDER")
+    End Function
+
+    ' Files with one index file for all (capture type 1): each file takes the index values of its row, a name and a
+    ' folder from them, keeps its subfolder and a TIFF is imported as PDF; a file whose row is not there yet waits.
+    <Fact>
+    Public Sub AdvancedImportTakesIndexFileValuesFolderStructureAndPdf()
+        Dim dir As String = Path.Combine(SqlServerFixture.Watch, "adv")
+        Directory.CreateDirectory(Path.Combine(dir, "north"))
+        SqlServerFixture.Scalar("INSERT INTO PROPERTIES (PROPERTYID,PROPERTYNAME,DATATYPE) VALUES ('PP0002','Dated','DATE')")
+        AddAdvancedFolder(dir, {"INDEXFILELOCATION", "FILENAME", "FOLDERLOCATION", "TIFFTOPDF", "MAINTAINFOLDERSTRUC"}, {0, "<<Supplier>>_<<Image_Filename>>", "<<Supplier>>", True, True})
+        Using bmp As New Drawing.Bitmap(20, 10)
+            bmp.Save(Path.Combine(dir, "north", "inv7.tif"), Drawing.Imaging.ImageFormat.Tiff)
+        End Using
+        File.WriteAllText(Path.Combine(dir, "north", "late.txt"), "no row yet")
+        File.WriteAllText(Path.Combine(dir, "north", "index.csv"), "File,Supplier,Dated" & vbCrLf & "C:\scan\inv7.tif,ACME,31.01.2026" & vbCrLf)
+        Using wf As New watchfolder(cs)
+            wf.GetDet()
+        End Using
+        Dim fileId As String = CStr(SqlServerFixture.Scalar("SELECT C.FILEID FROM CONTAINER C INNER JOIN FOLDERSTRUCTURE N ON N.FOLDERID=C.FOLDERID INNER JOIN FOLDERSTRUCTURE A ON A.FOLDERID=N.FOLDERHEADER " &
+            "WHERE C.FILENAME='ACME_inv7.pdf' AND N.FOLDERNAME='north' AND A.FOLDERNAME='ACME' AND A.FOLDERHEADER='FD00000001'"))
+        Assert.StartsWith("%PDF", Text.Encoding.ASCII.GetString(CType(SqlServerFixture.Scalar("SELECT DOCUMENT FROM CONTAINER WHERE FILEID=@p0", fileId), Byte()), 0, 4))
+        Assert.Equal("ACME", SqlServerFixture.Scalar("SELECT PROPERTYVALUE FROM FILEPROPERTIES WHERE FILEID=@p0 AND PROPERTYID='PP0001'", fileId))
+        Assert.Equal("01/31/2026", SqlServerFixture.Scalar("SELECT PROPERTYVALUE FROM FILEPROPERTIES WHERE FILEID=@p0 AND PROPERTYID='PP0002'", fileId))
+        Assert.Equal(0, Count("SELECT COUNT(*) FROM CONTAINER WHERE FILENAME LIKE '%late%'"))
+        Assert.True(File.Exists(Path.Combine(dir, "north", "late.txt")))
+        File.AppendAllText(Path.Combine(dir, "north", "index.csv"), "late.txt,Bolt,01.02.2026" & vbCrLf)
+        Using wf As New watchfolder(cs)
+            wf.GetDet()
+        End Using
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM CONTAINER WHERE FILENAME='Bolt_late.txt'"))
+    End Sub
+
+    ' Index file first (capture type 0): a new index file names its documents by the path they were captured under.
+    <Fact>
+    Public Sub AdvancedImportReadsTheIndexFileFirst()
+        Dim dir As String = Path.Combine(SqlServerFixture.Watch, "first")
+        Directory.CreateDirectory(dir)
+        AddAdvancedFolder(dir, {"READINDEXFILEFIRST", "CAPTUREDPATHTOREPLACE", "INDEXFILENAME"}, {True, "\\scanner\out", "batch*"})
+        File.WriteAllText(Path.Combine(dir, "p1.txt"), "page")
+        File.WriteAllText(Path.Combine(dir, "other.csv"), "File,Supplier,Dated" & vbCrLf & "\\scanner\out\p1.txt,Nobody,01.01.2026" & vbCrLf)
+        File.WriteAllText(Path.Combine(dir, "batch1.csv"), "File,Supplier,Dated" & vbCrLf & "\\scanner\out\p1.txt,Zeta,02.01.2026" & vbCrLf)
+        Using wf As New watchfolder(cs)
+            wf.GetDet()
+        End Using
+        Dim fileId As String = CStr(SqlServerFixture.Scalar("SELECT FILEID FROM CONTAINER WHERE FILENAME='p1.txt' AND FOLDERID='FD00000001'"))
+        Assert.Equal("Zeta", SqlServerFixture.Scalar("SELECT PROPERTYVALUE FROM FILEPROPERTIES WHERE FILEID=@p0 AND PROPERTYID='PP0001'", fileId))
+        Assert.False(File.Exists(Path.Combine(dir, "p1.txt")))
+        Assert.False(File.Exists(Path.Combine(dir, "batch1.csv")))
+        Assert.True(File.Exists(Path.Combine(dir, "other.csv")))
+    End Sub
+
     ''' <summary>A running workflow instance whose current step (S{n}) was assigned and is due as given.</summary>
     Private Shared Sub AddInstance(ByVal n As Integer, ByVal assigned As Date, ByVal due As Date, ByVal stepSql As String, ParamArray values() As Object)
         SqlServerFixture.Scalar("INSERT INTO WFSTEPS (STEPID,WFID,STEPNAME,PARTICIPANTS) VALUES (@p0,'WF00000001',@p1,'UR0101')", "ST" & n, "Approve " & n)
