@@ -85,7 +85,8 @@ Public Class watchfolder
                 If written > newest Then newest = written
             Next
         Else
-            For Each strFile As String In Directory.GetFiles(root, "*", option_)
+            ' Oldest first: a file waiting for its index file holds back the newer ones, taken with it at a later check.
+            For Each strFile As String In Directory.GetFiles(root, "*", option_).OrderBy(Function(f) File.GetLastWriteTime(f))
                 Dim written As Date = Written_(strFile)
                 If written <= since Then Continue For
                 If extensions.Length > 0 AndAlso Not extensions.Contains(Path.GetExtension(strFile).TrimStart("."c).ToUpper(Cl_En)) Then Continue For
@@ -94,7 +95,7 @@ Public Class watchfolder
                 If format <> "" Then
                     indexFile = FindIndex(strFile, dr, format, row)
                     ' Its index file is not there yet: the file waits for the next check.
-                    If row Is Nothing Then waiting = If(written < waiting, written, waiting) : Continue For
+                    If row Is Nothing Then waiting = written : Exit For
                 End If
                 files.Add(Tuple.Create(strFile, row, If(CBool(dr("IMPORTINDEXFILE")), indexFile, Nothing)))
                 If written > newest Then newest = written
