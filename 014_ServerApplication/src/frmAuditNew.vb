@@ -28,9 +28,10 @@ Public Class frmAuditNew
         gvAudit.GridControl = gdAudit
         gvAudit.OptionsBehavior.Editable = False
         btnClose = New SimpleButton With {.Location = New Point(697, 422), .Size = New Size(75, 23), .Text = "Close", .DialogResult = DialogResult.Cancel, .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right}
+        ' Sized before the anchored controls are added, so that they keep their places.
+        ClientSize = New Size(784, 456)
         Controls.AddRange(New Control() {gdAudit, btnClose})
         CancelButton = btnClose
-        ClientSize = New Size(784, 456)
         StartPosition = FormStartPosition.CenterParent
         Text = strDVTitleServer
     End Sub

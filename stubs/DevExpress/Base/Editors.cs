@@ -361,11 +361,15 @@ namespace DevExpress.XtraEditors
             form.Location = PointToScreen(new Point(0, Height));
             form.Show(FindForm());
             content.Focus();
+            Application.Idle += CloseWhenHidden;
             Properties.RaisePopup(this);
         }
+        // the drop-down goes when its editor is hidden (another tab, a closed window)
+        void CloseWhenHidden(object sender, EventArgs e) { if (!Visible || IsDisposed) ClosePopup(AcceptOnOutsideClick ? PopupCloseMode.Normal : PopupCloseMode.Cancel); }
         public void ClosePopup() => ClosePopup(PopupCloseMode.Normal);
         protected internal void ClosePopup(PopupCloseMode mode)
         {
+            Application.Idle -= CloseWhenHidden;
             if (!IsPopupOpen) return;
             var accept = mode != PopupCloseMode.Cancel;
             var e = new CloseUpEventArgs(accept ? PopupResult() : EditValue, accept, mode);

@@ -372,7 +372,9 @@ namespace DevExpress.XtraEditors.Repository
 
     public class RepositoryItemPopupContainerEdit : RepositoryItemPopupBase
     {
-        public PopupContainerControl PopupControl { get; set; }
+        PopupContainerControl popupControl;
+        // shown only in the drop-down: hidden where the form places it
+        public PopupContainerControl PopupControl { get => popupControl; set { popupControl = value; if (value != null) value.Visible = false; } }
         public event QueryResultValueEventHandler QueryResultValue;
         internal object RaiseQueryResultValue(object s, object v) { if (QueryResultValue == null) return v; var e = new QueryResultValueEventArgs { Value = v }; QueryResultValue(s, e); return e.Value; }
         protected override BaseEdit CreateEditorCore() => new PopupContainerEdit();

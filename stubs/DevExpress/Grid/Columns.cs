@@ -69,6 +69,8 @@ namespace DevExpress.XtraGrid.Columns
         {
             Type t = ValueType;
             if (t == null && list != null) t = ListBindingHelper.GetListItemProperties(list).Find(FieldName, true)?.PropertyType;
+            // an Object column shows what its first row holds (pictures in a picture column)
+            if (t == typeof(object) && list != null && list.Count > 0) t = ListBindingHelper.GetListItemProperties(list).Find(FieldName, true)?.GetValue(list[0])?.GetType() ?? t;
             DataGridViewColumn c;
             if (ColumnEdit is RepositoryItemCheckEdit ce) c = new DataGridViewCheckBoxColumn { TrueValue = ce.ValueChecked, FalseValue = ce.ValueUnchecked, IndeterminateValue = ce.ValueGrayed };
             else if (t == typeof(bool) || t == typeof(bool?)) c = new DataGridViewCheckBoxColumn();

@@ -264,7 +264,14 @@ namespace DevExpress.XtraGrid.Views.Grid
             if (d.Controls.OfType<VScrollBar>().Any(v => v.Visible)) avail -= SystemInformation.VerticalScrollBarWidth;
             if (cols.Count == 0 || avail < cols.Count * 10) return;
             fitting = true; bool was = GridControl.Binding; GridControl.Binding = true;
-            try { int used = 0; for (int i = 0; i < cols.Count; i++) { int w = i == cols.Count - 1 ? avail - used : avail * Math.Max(1, cols[i].width) / sum; cols[i].DgvColumn.Width = Math.Max(w, 10); used += w; } }
+            try
+            {
+                // columns narrower than 20 pixels (the grid's least width) keep 20; the others share the rest
+                var small = cols.Where(c => avail * Math.Max(1, c.width) / sum < 20).ToList();
+                foreach (var c in small) c.DgvColumn.Width = 20;
+                var rest = cols.Except(small).ToList(); avail -= small.Count * 20; sum = rest.Sum(c => Math.Max(1, c.width));
+                int used = 0; for (int i = 0; i < rest.Count; i++) { int w = i == rest.Count - 1 ? avail - used : avail * Math.Max(1, rest[i].width) / sum; rest[i].DgvColumn.Width = Math.Max(w, 20); used += w; }
+            }
             finally { fitting = false; GridControl.Binding = was; }
         }
         internal override void FormatCell(int h, GridColumn col, DataGridViewCellStyle style, object value)
