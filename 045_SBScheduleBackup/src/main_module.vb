@@ -150,6 +150,7 @@ Module main_module
                         If Not blnBkVerify Then
                             Exit Sub
                         End If
+                        If Directory.Exists(strDocsLocation) Then backupdocs1(strDocsLocation)
 
                         Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("lastIncrementalfolderpath", incremental_folderpath)
 
@@ -247,6 +248,8 @@ Module main_module
             full_lastbackupdate = Directory.GetCreationTime(full_path_temp)
             ' Back Up DB
             backupdb1(full_path, "Full")
+            ' The documents (when the repository keeps them as files) go beside the database backup, in the set's Docs folder.
+            If blnBkVerify AndAlso Directory.Exists(strDocsLocation) AndAlso copyDirectory(strDocsLocation, full_path & "\" & documentFolderName) Then Throw New IOException(Message("BR41"))
             WriteLogServer("Full Backup blnBkVerify=" & blnBkVerify & " bksets=" & bkSets)
             ' A negative bkSets turns pruning off. Pruning runs only after the new set has
             ' verified, so an unverified set never displaces an older one.
@@ -693,7 +696,7 @@ Module main_module
         Try
             alFileList = New ArrayList
             For i As Integer = 0 To fileName.Length - 1
-                Dim Str As String() = fileName(i).ToString.Split("\")
+                Dim Str As String() = fileName(i).ToString.Split("\"c, "/"c)
                 Dim strfileName As String = Str.Last
                 If strfileName.ToUpper.EndsWith(".BAK") Then
                     Dim strLen As Integer = strfileName.Length
@@ -720,7 +723,7 @@ Module main_module
         Try
             alFileList = New ArrayList
             For i As Integer = 0 To filename.Length - 1
-                Dim Str As String() = filename(i).ToString.Split("\")
+                Dim Str As String() = filename(i).ToString.Split("\"c, "/"c)
                 Dim strfileName As String = Str.Last
                 If strfileName.ToUpper.EndsWith(".BAK") Then
                     Dim strLen As Integer = strfileName.Length
