@@ -44,17 +44,19 @@ using (var c = new SqlConnection(cs.ConnectionString))
 // The passwords stay plain: the product encrypts them with a key that is a placeholder here, and the stand-in
 // takes any password.
 var key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"Software\Melranex\DVSB\Server");
-key.SetValue("SQLInstanceName", instance);
+// In the forms setup writes and the Server Manager reads: HOST\INSTANCE (the client connects by the port when one is
+// given) and the repository folder ending in "\DVSB Data" (MONO_IOMAP=all maps the backslash).
+key.SetValue("SQLInstanceName", @"127.0.0.1\MELRANEX," + port);
 key.SetValue("DBName", db);
 key.SetValue("DBUser", "sa");
 key.SetValue("SAPwd", pwd);
 key.SetValue("DVSBSa", pwd);
 key.SetValue("Adminpwd", pwd);
-key.SetValue("DocsLocation", docs);
+key.SetValue("DocsLocation", Path.GetDirectoryName(docs) + @"\" + Path.GetFileName(docs));
 key.SetValue("InstallDBbyUs", "True");
 key.SetValue("FileStreamExist", "True");
 key.Close();
 // The log folders the installer makes (the programs write DVServer_Log.log and DVClient_Log.log there).
 foreach (var f in new[] { System.Environment.SpecialFolder.CommonApplicationData, System.Environment.SpecialFolder.ApplicationData })
     try { System.IO.Directory.CreateDirectory(System.IO.Path.Combine(System.Environment.GetFolderPath(f), "Melranex")); } catch (System.Exception) { }
-System.Console.WriteLine("registry set: SQLInstanceName=" + instance + " DBName=" + db);
+System.Console.WriteLine("registry set: SQLInstanceName=127.0.0.1\\MELRANEX," + port + " DBName=" + db);

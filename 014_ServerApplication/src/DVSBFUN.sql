@@ -482,3 +482,21 @@ RETURNS TABLE
 AS
 RETURN (SELECT CURRENTPOSITION AS S FROM DOCIDSETTINGS WHERE CABINETID = @FID AND CURRENTPOSITION IS NOT NULL)
 GO
+-- The extension of a file name, after its last '.' ('' without one): 042 picks its PDFs and TIFFs by it, 014's
+-- report counts files by it. The callers pass 0 as @MODE.
+CREATE FUNCTION DBO.GETFILEEXTENSION (@FILENAME NVARCHAR(255), @MODE INT)
+RETURNS NVARCHAR(255)
+AS
+BEGIN
+    DECLARE @I INT, @P INT
+    SET @I = 0
+    SET @P = CHARINDEX('.', @FILENAME)
+    WHILE @P > 0
+    BEGIN
+        SET @I = @P
+        SET @P = CHARINDEX('.', @FILENAME, @I + 1)
+    END
+    IF @I = 0 RETURN ''
+    RETURN SUBSTRING(@FILENAME, @I + 1, LEN(@FILENAME))
+END
+GO

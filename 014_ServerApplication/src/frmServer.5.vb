@@ -327,6 +327,78 @@ Partial Public Class frmServer
         registrykey.SetValue("OCRCPU", spCPU.EditValue)
 
     End Sub
+
+    ''' <summary>OCR tab options, stored where Display_OCR and the OCR service read them.</summary>
+    Private Sub ceOCRPDF_CheckStateChanged(sender As Object, e As EventArgs) Handles ceOCRPDF.CheckStateChanged
+        Try
+            Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("OCRPDFImports", ceOCRPDF.Checked)
+            Display_OCR()
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error = True Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub chkTifftoPdf_CheckedChanged(sender As Object, e As EventArgs) Handles chkTifftoPdf.CheckedChanged
+        Try
+            Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("TifftoPdf", chkTifftoPdf.Checked.ToString)
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error = True Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub spSplitCount_EditValueChanged(sender As Object, e As EventArgs) Handles spSplitCount.EditValueChanged
+        Try
+            Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("SPLITBACKUP", CInt(spSplitCount.EditValue))
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error = True Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>Index 0 turns the OCR service on (started as the Services tab starts it), 1 off.</summary>
+    Private Sub rgOCRService_SelectedIndexChanged(sender As Object, e As EventArgs) Handles rgOCRService.SelectedIndexChanged
+        Try
+            ' Display_OCR sets the index from the stored value: only a change is acted on.
+            If CStr(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("OCRService")) = (rgOCRService.SelectedIndex = 0).ToString Then Exit Sub
+            Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("OCRService", (rgOCRService.SelectedIndex = 0).ToString)
+            Refresh_Service()
+            If rgOCRService.SelectedIndex = 0 Then Start_Service(Service.OCRService) Else Stop_Service(Service.OCRService, True)
+            ServiceControll()
+            RefreshIcon()
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error = True Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub btnOCRrefresh_Click(sender As Object, e As EventArgs) Handles btnOCRrefresh.Click
+        Display_OCR()
+    End Sub
+
+    ''' <summary>Each count's link lists its files in frmOCRSummary.</summary>
+    Private Sub hleOCR_OpenLink(sender As Object, e As DevExpress.XtraEditors.Controls.OpenLinkEventArgs) Handles hleFileOCRed.OpenLink, hlePendingOCR.OpenLink, hleFailedOCR.OpenLink, hleNotmarkedOCR.OpenLink, hleTextBase.OpenLink
+        e.Handled = True
+        Dim kind As frmOCRSummary.OCRlist = frmOCRSummary.OCRlist.FileOCRed
+        If sender Is hlePendingOCR Then kind = frmOCRSummary.OCRlist.PendingOCRed
+        If sender Is hleFailedOCR Then kind = frmOCRSummary.OCRlist.FailedOCRed
+        If sender Is hleNotmarkedOCR Then kind = frmOCRSummary.OCRlist.NotMarkedOCR
+        If sender Is hleTextBase Then kind = frmOCRSummary.OCRlist.TextBaseOCR
+        Using f As New frmOCRSummary(kind)
+            f.ShowDialog(Me)
+        End Using
+    End Sub
+
+    ''' <summary>The purchase links open the maker's client centre, as frmActExpired does.</summary>
+    Private Sub hplnkPurchase_OpenLink(sender As Object, e As DevExpress.XtraEditors.Controls.OpenLinkEventArgs) Handles hplnkPurchase.OpenLink, hplnkOCRPurchase.OpenLink
+        e.Handled = True
+        Try
+            Process.Start("https://www.vendor-portal.example/ClientCenter/")
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+        End Try
+    End Sub
     ''' <summary>
     ''' Column names used below must match the SELECT list, or Columns.Item fails and the error is
     ''' logged.

@@ -90,6 +90,88 @@ Partial Public Class frmServer
         Me.Close()
     End Sub
 
+    Private Sub btnExit_Click(sender As Object, e As EventArgs) Handles btnExit.Click
+        popExit_ItemClick(sender, Nothing)
+    End Sub
+
+    ''' <summary>The tray menu's service commands act on every service, as the Services tab's buttons do.</summary>
+    Private Sub popStartSer_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles popStartSer.ItemClick
+        StartAllServices()
+    End Sub
+
+    Private Sub popStopSer_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles popStopSer.ItemClick
+        StopAllServices()
+    End Sub
+
+    Private Sub popRestartSer_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles popRestartSer.ItemClick
+        RestartAllServices()
+    End Sub
+
+    ''' <summary>
+    ''' Log out: the tray-only mode (ConnMode.Logoff) as a start with the login's Ignore gives it.
+    ''' Log in (the tray item in that mode): the login again, then the window as at a connected start.
+    ''' </summary>
+    Private Sub btnLogout_Click(sender As Object, e As EventArgs) Handles btnLogout.Click
+        Try
+            strConnectMode = ConnMode.Logoff
+            dvpNotifyIcon.Text = My.Resources.DVSB_LogOff
+            NotifyIconMenu()
+            showtab_change(False, "SQL")
+            selectTab("SERVICE")
+            btnLogout.Enabled = False
+            Me.Visible = False
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error = True Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub hlnkLogOut_OpenLink(sender As Object, e As DevExpress.XtraEditors.Controls.OpenLinkEventArgs) Handles hlnkLogOut.OpenLink
+        e.Handled = True
+        btnLogout_Click(sender, e)
+    End Sub
+
+    Private Sub popLogOutIn_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles popLogOutIn.ItemClick
+        Try
+            If strConnectMode <> ConnMode.Logoff Then
+                btnLogout_Click(sender, e)
+                Exit Sub
+            End If
+            Using f As New frmLogin
+                If f.ShowDialog() <> DialogResult.OK Then Exit Sub
+            End Using
+            strConnectMode = ConnMode.Connect
+            popOpen.Enabled = True
+            popLogOutIn.Caption = New System.ComponentModel.ComponentResourceManager(GetType(frmServer)).GetString("popLogOutIn.Caption")
+            dvpNotifyIcon.Text = My.Resources.DVSB_ServerManager
+            showtab_change(chkServices("sqlservices") AndAlso chkServices("fileserver"), "SERVER")
+            btnLogout.Enabled = True
+            popOpen_ItemClick(sender, e)
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error = True Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>The Others tab's shortcuts and the logged-in count's Details go to their nodes of the tree.</summary>
+    Private Sub Shortcut_Click(sender As Object, e As EventArgs) Handles Services.Click, SimpleButton4.Click, SimpleButton5.Click
+        Dim caption As String = My.Resources.frmServer_trvLeft_Node1
+        If sender Is SimpleButton4 Then caption = My.Resources.frmServer_trvLeft_Node4
+        If sender Is SimpleButton5 Then caption = My.Resources.frmServer_trvLeft_Node5
+        If sender Is hlDetails Then caption = My.Resources.frmServer_trvLeft_Node45
+        For Each n As DevExpress.XtraTreeList.Nodes.TreeListNode In trvleft.GetNodeList()
+            If CStr(n.GetValue(0)) = caption Then
+                trvleft.SetFocusedNode(n)
+                Exit For
+            End If
+        Next
+    End Sub
+
+    Private Sub hlDetails_OpenLink(sender As Object, e As DevExpress.XtraEditors.Controls.OpenLinkEventArgs) Handles hlDetails.OpenLink
+        e.Handled = True
+        Shortcut_Click(sender, e)
+    End Sub
+
     ''' <summary>
     ''' Shows the licence state on the Licensing tab from what IsRegister, UserCount and the
     ''' activation left in MainModule. strMode "OA" is the OCR key, whose labels frmActivation sets.
@@ -109,6 +191,30 @@ Partial Public Class frmServer
             WriteLogServer(ex.ToString)
             If Show_Error = True Then MessageBox.Show(ex.ToString)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Licensing tab: the activation window for the product keys ("S") or the OCR key ("OA"); it
+    ''' writes the keys it accepts and calls Licensekey back.
+    ''' </summary>
+    Private Sub cmdActivate_Click(sender As Object, e As EventArgs) Handles cmdActivate.Click, cmdOCRActivate.Click
+        Try
+            Using f As New frmActivation(If(sender Is cmdOCRActivate, "OA", "S"))
+                f.ShowDialog(Me)
+            End Using
+            Licensekey("S")
+            Display_OCR()
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error = True Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>The keys activated on this machine, with their user counts.</summary>
+    Private Sub cmdDeactlivateKey_Click(sender As Object, e As EventArgs) Handles cmdDeactlivateKey.Click
+        Using f As New FrmKeyDetails
+            f.ShowDialog(Me)
+        End Using
     End Sub
 
     ''' <summary>

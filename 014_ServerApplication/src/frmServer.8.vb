@@ -11,6 +11,203 @@ Partial Public Class frmServer
     ''' <summary>The view of the grid being printed by Grid_Print.</summary>
     Private dv As DevExpress.XtraGrid.Views.Grid.GridView
 
+#Region "Reports tab"
+    ''' <summary>Caption of the report last shown in grdReport, for the print and export items.</summary>
+    Private strReportCaption As String = ""
+
+    ''' <summary>
+    ''' Fills grdReport with a report's rows, numbered in a first column Column1 (the layout
+    ''' Grid_Print expects, where an unnamed count is Column2), shows the count and the print preview.
+    ''' </summary>
+    Private Sub FillReport(ByVal caption As String, ByVal sql As String, Optional ByVal subTitle As String = "", Optional ByVal names As ArrayList = Nothing, Optional ByVal values As ArrayList = Nothing)
+        Try
+            WaitCursor()
+            Dim dt As New DataTable
+            objDB.OpenConnection()
+            Using cmd As New SqlCommand(sql, objDB.sqlcon), da As New SqlDataAdapter(cmd)
+                For i As Integer = 0 To If(names Is Nothing, 0, names.Count) - 1
+                    cmd.Parameters.AddWithValue("@" & CStr(names(i)), values(i))
+                Next
+                da.Fill(dt)
+            End Using
+            Dim no As DataColumn = dt.Columns.Add("Column1", GetType(Integer))
+            no.SetOrdinal(0)
+            For i As Integer = 0 To dt.Rows.Count - 1
+                dt.Rows(i)(0) = i + 1
+            Next
+            gvReport.Columns.Clear()
+            grdReport.DataSource = dt
+            gvReport.PopulateColumns()
+            gvReport.Columns(0).Caption = "#"
+            lblCount.Text = CStr(dt.Rows.Count)
+            strReportCaption = caption
+            Grid_Print(grdReport, caption, subTitle)
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        Finally
+            DefaultCursorSB()
+        End Try
+    End Sub
+
+    ''' <summary>The ids checked in a users/groups list, as a parameter list @P0, @P1 ... ("" when none is checked).</summary>
+    Private Function CheckedIn(ByVal chk As DevExpress.XtraEditors.CheckedComboBoxEdit, ByVal names As ArrayList, ByVal values As ArrayList) As String
+        Dim ids As New List(Of String)
+        For Each item As DevExpress.XtraEditors.Controls.CheckedListBoxItem In chk.Properties.Items
+            If item.CheckState = CheckState.Checked Then
+                names.Add("P" & names.Count)
+                values.Add(item.Value)
+                ids.Add("@P" & (names.Count - 1))
+            End If
+        Next
+        Return If(ids.Count = 0, "", " IN (" & String.Join(",", ids) & ")")
+    End Function
+
+    ''' <summary>The owner lists are filled with the users when first opened.</summary>
+    Private Sub chkOwner_Popup(sender As Object, e As EventArgs) Handles chkCheckedOutOwner.Popup, chkFileListOwner.Popup
+        Dim chk As DevExpress.XtraEditors.CheckedComboBoxEdit = CType(sender, DevExpress.XtraEditors.CheckedComboBoxEdit)
+        If chk.Properties.Items.Count > 0 Then Exit Sub
+        FillCheckedList(chk, "SELECT USERID, USERNAME FROM USERMASTER ORDER BY USERNAME")
+    End Sub
+
+    Private Sub FillCheckedList(ByVal chk As DevExpress.XtraEditors.CheckedComboBoxEdit, ByVal sql As String)
+        Try
+            For Each dr As DataRow In objDB.cmdDataTable(sql).Rows
+                chk.Properties.Items.Add(New DevExpress.XtraEditors.Controls.CheckedListBoxItem(CStr(dr(0)).Trim, CStr(dr(1))))
+            Next
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>The date ranges of the two "new files" reports: the chosen period, or the dates given for Custom.</summary>
+    Private Sub cmbRange_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbRange.SelectedIndexChanged, cmbRange1.SelectedIndexChanged
+        Dim cmb As DevExpress.XtraEditors.ComboBoxEdit = CType(sender, DevExpress.XtraEditors.ComboBoxEdit)
+        Dim dtF As DevExpress.XtraEditors.DateEdit = If(cmb Is cmbRange, dtFrom, dtFrom1)
+        Dim dtT As DevExpress.XtraEditors.DateEdit = If(cmb Is cmbRange, dtTo, dtTo1)
+        Dim today As Date = Date.Today
+        Dim week As Date = today.AddDays(-CInt(today.DayOfWeek))
+        Dim month As New Date(today.Year, today.Month, 1)
+        Dim r As Date() = Nothing
+        Select Case cmb.SelectedIndex
+            Case 0 : r = {today, today}
+            Case 1 : r = {today.AddDays(-1), today.AddDays(-1)}
+            Case 2 : r = {week, today}
+            Case 3 : r = {week.AddDays(-7), week.AddDays(-1)}
+            Case 4 : r = {month, today}
+            Case 5 : r = {month.AddMonths(-1), month.AddDays(-1)}
+            Case 6 : r = {New Date(today.Year, 1, 1), today}
+            Case 7 : r = {New Date(today.Year - 1, 1, 1), New Date(today.Year - 1, 12, 31)}
+        End Select
+        dtF.Enabled = r Is Nothing
+        dtT.Enabled = r Is Nothing
+        If r IsNot Nothing Then
+            dtF.DateTime = r(0)
+            dtT.DateTime = r(1)
+        End If
+    End Sub
+
+    Private Const FileCond As String = " C.FILEDELETEFLAG = 'N'"
+
+    Private Sub btnCabinetReport_Click(sender As Object, e As EventArgs) Handles btnCabinetReport.Click
+        FillReport(lblCabinetReport.Text, "SELECT F.FOLDERNAME, COUNT(C.FILEID) AS Column2 FROM FOLDERSTRUCTURE F LEFT JOIN CONTAINER C ON" & FileCond & " AND LEFT(DBO.ABSOLUTENAMEPATH(C.FILEID, 'N'), 10) = F.FOLDERID WHERE (F.FOLDERHEADER IS NULL OR F.FOLDERHEADER = '0') AND F.FOLDERDELETEFLAG = 'N' GROUP BY F.FOLDERID, F.FOLDERNAME ORDER BY F.FOLDERNAME")
+    End Sub
+
+    Private Sub btnOCRReport_Click(sender As Object, e As EventArgs) Handles btnOCRReport.Click
+        FillReport(lblOCRSummary.Text, "SELECT N.NAME AS Column2, COUNT(C.FILEID) AS Column3 FROM (SELECT 1 AS SEQ, 'OCRed' AS NAME, 7 AS FLAG UNION ALL SELECT 2, 'Pending', 1 UNION ALL SELECT 2, 'Pending', 3 UNION ALL SELECT 2, 'Pending', 5 UNION ALL SELECT 2, 'Pending', 12 UNION ALL SELECT 3, 'Failed', 6 UNION ALL SELECT 3, 'Failed', 10 UNION ALL SELECT 4, 'Text-based PDF', 4) N LEFT JOIN CONTAINER C ON C.OCR_FLAG = N.FLAG AND" & FileCond & " GROUP BY N.SEQ, N.NAME ORDER BY N.SEQ")
+    End Sub
+
+    Private Sub cmdOwnerReport_Click(sender As Object, e As EventArgs) Handles cmdOwnerReport.Click
+        FillReport(lblOwnWiseReport.Text, "SELECT U.USERNAME, COUNT(C.FILEID) AS Column2 FROM CONTAINER C JOIN USERMASTER U ON U.USERID = C.OWNERID WHERE" & FileCond & " GROUP BY U.USERNAME ORDER BY U.USERNAME")
+    End Sub
+
+    Private Sub btnCheckedoutReport_Click(sender As Object, e As EventArgs) Handles btnCheckedoutReport.Click
+        FillReport(lblCheckedoutByUserReport.Text, "SELECT U.USERNAME, COUNT(C.FILEID) AS Column2 FROM CONTAINER C JOIN USERMASTER U ON U.USERID = C.CHECKOUTBY WHERE C.CHECKOUTFLG = 1 AND" & FileCond & " GROUP BY U.USERNAME ORDER BY U.USERNAME")
+    End Sub
+
+    Private Sub btnCheckoutFileReport_Click(sender As Object, e As EventArgs) Handles btnCheckoutFileReport.Click
+        Dim names As New ArrayList, values As New ArrayList
+        Dim owners As String = CheckedIn(chkCheckedOutOwner, names, values)
+        FillReport(lblCheckoutFileList.Text, "SELECT C.FILENAME, DBO.NAMEPATH(C.FILEID, 'N') AS LOCATION, U.USERNAME FROM CONTAINER C JOIN USERMASTER U ON U.USERID = C.CHECKOUTBY WHERE C.CHECKOUTFLG = 1 AND" & FileCond & If(owners = "", "", " AND C.CHECKOUTBY" & owners) & " ORDER BY C.FILENAME", "", names, values)
+    End Sub
+
+    Private Sub btnOwnerReport_Click(sender As Object, e As EventArgs) Handles btnOwnerReport.Click
+        Dim names As New ArrayList, values As New ArrayList
+        Dim owners As String = CheckedIn(chkFileListOwner, names, values)
+        FillReport(lblOwnerwiseReport.Text, "SELECT C.FILENAME, DBO.NAMEPATH(C.FILEID, 'N') AS LOCATION, U.USERNAME FROM CONTAINER C JOIN USERMASTER U ON U.USERID = C.OWNERID WHERE" & FileCond & If(owners = "", "", " AND C.OWNERID" & owners) & " ORDER BY U.USERNAME, C.FILENAME", "", names, values)
+    End Sub
+
+    Private Sub btnVersionReport_Click(sender As Object, e As EventArgs) Handles btnVersionReport.Click
+        FillReport(lblVersions.Text & " " & CInt(spnVersion.Value), "SELECT C.FILENAME, DBO.NAMEPATH(C.FILEID, 'N') AS LOCATION, C.VERSIONS FROM CONTAINER C WHERE" & FileCond & " AND C.VERSIONS > @VERSIONS ORDER BY C.VERSIONS DESC, C.FILENAME", "", New ArrayList From {"VERSIONS"}, New ArrayList From {CInt(spnVersion.Value)})
+    End Sub
+
+    Private Sub btnTotalFileProfile_Click(sender As Object, e As EventArgs) Handles btnTotalFileProfile.Click
+        FillReport(My.Resources.TotalFilesbyProfile, "SELECT P.PROFILENAME, COUNT(C.FILEID) AS Column2 FROM PROFILE P LEFT JOIN CONTAINER C ON C.PROFID = P.PROFILEID AND" & FileCond & " GROUP BY P.PROFILENAME ORDER BY P.PROFILENAME")
+    End Sub
+
+    Private Sub btnUserGroupListing_Click(sender As Object, e As EventArgs) Handles btnUserGroupListing.Click
+        If chkUserGroupList.Properties.Items.Count = 0 Then FillCheckedList(chkUserGroupList, "SELECT GROUPID, GROUPNAME FROM GROUPMASTER ORDER BY GROUPNAME")
+        Dim names As New ArrayList, values As New ArrayList
+        Dim groups As String = CheckedIn(chkUserGroupList, names, values)
+        FillReport(lblGrpUserListing.Text, "SELECT G.GROUPNAME, U.USERNAME, U.FULLNAME FROM GROUPMASTER G JOIN USERGROUP UG ON UG.GROUPID = G.GROUPID JOIN USERMASTER U ON U.USERID = UG.USERID" & If(groups = "", "", " WHERE G.GROUPID" & groups) & " ORDER BY G.GROUPNAME, U.USERNAME", "", names, values)
+    End Sub
+
+    Private Sub btnAssignedProfileReport_Click(sender As Object, e As EventArgs) Handles btnAssignedProfileReport.Click
+        If chkAssignProfile.Properties.Items.Count = 0 Then
+            For Each dr As DataRow In objDB.cmdDataTable("SELECT PROFILENAME FROM PROFILE ORDER BY PROFILENAME").Rows
+                chkAssignProfile.Properties.Items.Add(dr(0))
+            Next
+        End If
+        Dim chosen As String = chkAssignProfile.Text
+        FillReport(lblAssignProfile.Text, "SELECT P.PROFILENAME, C.FILENAME, DBO.NAMEPATH(C.FILEID, 'N') AS LOCATION FROM CONTAINER C JOIN PROFILE P ON P.PROFILEID = C.PROFID WHERE" & FileCond & If(chosen = "", "", " AND P.PROFILENAME = @PROFILENAME") & " ORDER BY P.PROFILENAME, C.FILENAME", chosen, New ArrayList From {"PROFILENAME"}, New ArrayList From {chosen})
+    End Sub
+
+    Private Sub btnExtReport_Click(sender As Object, e As EventArgs) Handles btnExtReport.Click
+        FillReport(lblExtReport.Text, "SELECT UPPER(DBO.GETFILEEXTENSION(C.FILENAME, 0)) AS DOCUMENTEXTENSION, COUNT(C.FILEID) AS Column2 FROM CONTAINER C WHERE" & FileCond & " GROUP BY UPPER(DBO.GETFILEEXTENSION(C.FILENAME, 0)) ORDER BY 1")
+    End Sub
+
+    Private Sub btnNewFiles_Click(sender As Object, e As EventArgs) Handles btnNewFilesCabinet.Click, btnNewFilesUser.Click
+        Dim byCabinet As Boolean = sender Is btnNewFilesCabinet
+        Dim f As Date = If(byCabinet, dtFrom, dtFrom1).DateTime.Date
+        Dim t As Date = If(byCabinet, dtTo, dtTo1).DateTime.Date
+        Dim range As String = Format(f, "d") & " - " & Format(t, "d")
+        Dim group As String = If(byCabinet, "(SELECT FOLDERNAME FROM FOLDERSTRUCTURE WHERE FOLDERID = LEFT(DBO.ABSOLUTENAMEPATH(C.FILEID, 'N'), 10)) AS FOLDERNAME", "U.USERNAME")
+        FillReport(If(byCabinet, My.Resources.NewFilesAddedbyCabinet, My.Resources.NewFilesaddedbyUser), "SELECT " & group & ", C.FILENAME, C.FILECREATEDDATE FROM CONTAINER C LEFT JOIN USERMASTER U ON U.USERID = C.OWNERID WHERE" & FileCond & " AND C.FILECREATEDDATE >= @FROMDATE AND C.FILECREATEDDATE < @TODATE ORDER BY 1, C.FILENAME", range, New ArrayList From {"FROMDATE", "TODATE"}, New ArrayList From {f, t.AddDays(1)})
+    End Sub
+
+    ''' <summary>The report menu's items: the shown report's print preview, or its rows written to a file.</summary>
+    Private Sub btnReport_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnReport.ItemClick
+        If grdReport.DataSource IsNot Nothing Then Grid_Print(grdReport, strReportCaption)
+    End Sub
+
+    Private Sub btnExport_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnCSV.ItemClick, btnPDF.ItemClick, btnXLS.ItemClick, btnXLSX.ItemClick, btnXML.ItemClick
+        Try
+            If grdReport.DataSource Is Nothing Then Exit Sub
+            Dim ext As String = If(e.Item Is btnCSV, "csv", If(e.Item Is btnPDF, "pdf", If(e.Item Is btnXLS, "xls", If(e.Item Is btnXLSX, "xlsx", "xml"))))
+            Using sf As New SaveFileDialog With {.DefaultExt = ext, .Filter = ext.ToUpper & " Files|*." & ext, .FileName = "Melranex." & ext}
+                If sf.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+                If ext = "xml" Then
+                    CType(grdReport.DataSource, DataTable).WriteXml(sf.FileName, XmlWriteMode.WriteSchema)
+                    Exit Sub
+                End If
+                Dim ps As New DevExpress.XtraPrinting.PrintingSystem
+                Dim link As New DevExpress.XtraPrinting.PrintableComponentLink With {.Component = grdReport, .Landscape = True, .PrintingSystem = ps}
+                link.CreateDocument()
+                Select Case ext
+                    Case "csv" : ps.ExportToCsv(sf.FileName)
+                    Case "pdf" : ps.ExportToPdf(sf.FileName)
+                    Case "xls" : ps.ExportToXls(sf.FileName)
+                    Case Else : ps.ExportToXlsx(sf.FileName)
+                End Select
+            End Using
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+#End Region
+
     ''' <summary>
     ''' Builds a print preview for the grid, styled by the report kind named at the start of
     ''' strHeaderCaption. Statistics kinds add a pie chart and a bar chart bound to the same data as
