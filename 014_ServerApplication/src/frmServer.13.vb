@@ -602,6 +602,139 @@ Partial Public Class frmServer
 
 #End Region
 
+#Region "Others, full-text search, help and proxy"
+    ''' <summary>
+    ''' A tab's settings as it is opened: the Proxy Setting tab hosts ucProxySettings (built once),
+    ''' the Others tab shows the stored options.
+    ''' </summary>
+    Private Sub tcServer_SelectedPageChanged(sender As Object, e As DevExpress.XtraTab.TabPageChangedEventArgs) Handles tcServer.SelectedPageChanged
+        Try
+            If e.Page Is tpProxySetting AndAlso tpProxySetting.Controls.Count = 0 Then
+                tpProxySetting.Controls.Add(New ucProxySettings With {.Dock = DockStyle.Fill})
+            ElseIf e.Page Is tpOthers Then
+                LoadOtherSettings()
+            End If
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>A SERVERSETTINGS value as the clients read it ("" when not set).</summary>
+    Private Function ServerSetting(ByVal tag As String) As String
+        objDB.OpenConnection()
+        Using cmd As New SqlCommand("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME=@TAGNAME", objDB.sqlcon)
+            cmd.Parameters.AddWithValue("@TAGNAME", tag)
+            Dim v As Object = cmd.ExecuteScalar()
+            Return If(v Is Nothing OrElse IsDBNull(v), "", CStr(v))
+        End Using
+    End Function
+
+    Private Sub SaveServerSetting(ByVal tag As String, ByVal value As String)
+        objDB.cmdExecuteNonQuery("DELETE FROM SERVERSETTINGS WHERE TAGNAME=@TAGNAME; INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES (@TAGNAME, @TAGVAL)", New ArrayList From {"TAGNAME", "TAGVAL"}, New ArrayList From {tag, value})
+    End Sub
+
+    Private Const StartupKey As String = "Software\Microsoft\Windows\CurrentVersion\Run"
+
+    ''' <summary>The Others tab's options, loaded without running their change handlers.</summary>
+    Private Sub LoadOtherSettings()
+        For Each c As DevExpress.XtraEditors.CheckEdit In {chkAutoDocStamp, chkMsOfficeSaveLocal, chkMsofficeSaveOverride, chkStartup}
+            c.Properties.LockEvents()
+        Next
+        Try
+            chkAutoDocStamp.Checked = ServerSetting("ENABLEAUTOSTAMP").Trim.ToUpperInvariant = "TRUE"
+            txtAutomaticStamp.Text = ServerSetting("AUTOSTAMPIDFORMULA")
+            cmbPositionOptions.SelectedIndex = CInt(Val(ServerSetting("AUTOSTAMPPOSITION")))
+            cmbPageOptions.SelectedIndex = CInt(Val(ServerSetting("AUTOSTAMPPAGES")))
+            If ServerSetting("AUTOSTAMPFONT") <> "" Then spnFontSize.EditValue = Val(ServerSetting("AUTOSTAMPFONT"))
+            chkAutoDocStamp_CheckedChanged(chkAutoDocStamp, EventArgs.Empty)
+            chkMsOfficeSaveLocal.Checked = ServerSetting("MSOFFICERMVLOCALSAVE").Trim.ToUpperInvariant <> "TRUE"
+            chkMsofficeSaveOverride.Checked = ServerSetting("MSOFFICESAVEOVERRIDE").Trim.ToUpperInvariant = "TRUE"
+            Dim run As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(StartupKey)
+            chkStartup.Checked = run IsNot Nothing AndAlso run.GetValue(strDVTitleServer) IsNot Nothing
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        Finally
+            For Each c As DevExpress.XtraEditors.CheckEdit In {chkAutoDocStamp, chkMsOfficeSaveLocal, chkMsofficeSaveOverride, chkStartup}
+                c.Properties.UnLockEvents()
+            Next
+        End Try
+    End Sub
+
+    ''' <summary>The stamp's options are open only while automatic stamping is on.</summary>
+    Private Sub chkAutoDocStamp_CheckedChanged(sender As Object, e As EventArgs) Handles chkAutoDocStamp.CheckedChanged
+        For Each c As Control In {txtAutomaticStamp, btnAutomaticStamp, cmbPositionOptions, cmbPageOptions, spnFontSize}
+            c.Enabled = chkAutoDocStamp.Checked
+        Next
+    End Sub
+
+    ''' <summary>Saves the automatic stamp where the import, scan and Office clients read it.</summary>
+    Private Sub btnStampSave_OpenLink(sender As Object, e As DevExpress.XtraEditors.Controls.OpenLinkEventArgs) Handles btnStampSave.OpenLink
+        e.Handled = True
+        Try
+            SaveServerSetting("ENABLEAUTOSTAMP", chkAutoDocStamp.Checked.ToString.ToUpperInvariant)
+            SaveServerSetting("AUTOSTAMPIDFORMULA", txtAutomaticStamp.Text)
+            SaveServerSetting("AUTOSTAMPPOSITION", CStr(cmbPositionOptions.SelectedIndex))
+            SaveServerSetting("AUTOSTAMPPAGES", CStr(cmbPageOptions.SelectedIndex))
+            SaveServerSetting("AUTOSTAMPFONT", CStr(spnFontSize.Value))
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub btnStampCancel_OpenLink(sender As Object, e As DevExpress.XtraEditors.Controls.OpenLinkEventArgs) Handles btnStampCancel.OpenLink
+        e.Handled = True
+        LoadOtherSettings()
+    End Sub
+
+    Private Sub chkMsOffice_CheckedChanged(sender As Object, e As EventArgs) Handles chkMsOfficeSaveLocal.CheckedChanged, chkMsofficeSaveOverride.CheckedChanged
+        Try
+            If sender Is chkMsOfficeSaveLocal Then
+                SaveServerSetting("MSOFFICERMVLOCALSAVE", (Not chkMsOfficeSaveLocal.Checked).ToString.ToUpperInvariant)
+            Else
+                SaveServerSetting("MSOFFICESAVEOVERRIDE", chkMsofficeSaveOverride.Checked.ToString.ToUpperInvariant)
+            End If
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>Start with Windows: the Server Manager in the user's Run key.</summary>
+    Private Sub chkStartup_CheckedChanged(sender As Object, e As EventArgs) Handles chkStartup.CheckedChanged
+        Try
+            Dim run As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(StartupKey)
+            If chkStartup.Checked Then run.SetValue(strDVTitleServer, """" & Application.ExecutablePath & """") Else run.DeleteValue(strDVTitleServer, False)
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub btnFilePurge_Click(sender As Object, e As EventArgs) Handles btnFilePurge.Click
+        Using f As New frmPurgeFiles
+            f.ShowDialog(Me)
+        End Using
+    End Sub
+
+    Private Sub cmdReload_Click(sender As Object, e As EventArgs) Handles cmdReload.Click
+        FillDocTypes()
+    End Sub
+
+    ''' <summary>The help links open the maker's help pages; Online help is the page setup's shortcut opens.</summary>
+    Private Sub lnkHelp_OpenLink(sender As Object, e As DevExpress.XtraEditors.Controls.OpenLinkEventArgs) Handles lnkOnlineHelp.OpenLink, lnkClientConn.OpenLink, lnkIndexingTrouble.OpenLink, lnkOpenSupportticket.OpenLink, lnkOthersRes.OpenLink, lnkWhatsnew.OpenLink, lnkFullText.OpenLink
+        e.Handled = True
+        Dim page As String = If(sender Is lnkOnlineHelp, "OnlineHelp-SB.html", CType(sender, Control).Name & ".redir.htm")
+        Try
+            Process.Start("http://www.help-portal.example/redir/sb/" & page)
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+        End Try
+    End Sub
+#End Region
+
 #Region "Tab lists"
     ''' <summary>
     ''' Binds a list to a grid and shows only the named columns, in that order, with their captions.
