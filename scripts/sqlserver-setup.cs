@@ -55,7 +55,23 @@ key.SetValue("Adminpwd", pwd);
 key.SetValue("DocsLocation", Path.GetDirectoryName(docs) + @"\" + Path.GetFileName(docs));
 key.SetValue("InstallDBbyUs", "True");
 key.SetValue("FileStreamExist", "True");
+// The language the installer was run in (the alert service, 002, starts its timers only when it is set).
+key.SetValue("LNCULTURE", "en-US");
 key.Close();
+// The e-mail capture service (047) reads the same values under its own key.
+key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"Software\Melranex\TORRIVEL\Server");
+key.SetValue("SQLInstanceName", instance);
+key.SetValue("DBName", db);
+key.SetValue("TORRIVELSa", pwd);
+key.Close();
+// The scheduled backup's settings as setup leaves them (014 fmrser's defaults and the folder frmSetup asks for):
+// DVSB_BACKUP (~/DVSB Backup), one file per full backup, every set kept, no scheduled full backup yet.
+var bkey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"Software\Melranex\DVSB\Server");
+string backup = (string)env["DVSB_BACKUP"] ?? Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.UserProfile), "DVSB Backup");
+Directory.CreateDirectory(backup);
+foreach (var v in new[] { new[] { "schBackupLocation", backup }, new[] { "SPLITSCHBACKUP", "1" }, new[] { "bkSets", "-1" }, new[] { "backupflag", "manual" } })
+    if (bkey.GetValue(v[0]) == null) bkey.SetValue(v[0], v[1]);
+bkey.Close();
 // The log folders the installer makes (the programs write DVServer_Log.log and DVClient_Log.log there).
 foreach (var f in new[] { System.Environment.SpecialFolder.CommonApplicationData, System.Environment.SpecialFolder.ApplicationData })
     try { System.IO.Directory.CreateDirectory(System.IO.Path.Combine(System.Environment.GetFolderPath(f), "Melranex")); } catch (System.Exception) { }
