@@ -498,6 +498,8 @@ BEGIN
     END
     IF @I = 0 RETURN ''
     RETURN SUBSTRING(@FILENAME, @I + 1, LEN(@FILENAME))
+END
+GO
 
 -- ==== clsFileStream (004; 005, 022, 025, 038) and the downloads of 002, 009, 040, 042, 052 ====
 

@@ -1323,6 +1323,7 @@ CREATE TABLE EMAILJOBATTACHMENTS (
 GO
 -- 042's OCR service marks digitally signed PDFs (left as they are, OCR_FLAG 11) with DIGISIGN 1; 023 shows it.
 ALTER TABLE CONTAINER ADD DIGISIGN SMALLINT NULL
+GO
 
 -- ==== 002 EmailAlertService ====
 -- The events of the files and folders under an e-mail alert (EMAILALERTFREQUENCY) that its next digest lists.

@@ -452,6 +452,179 @@ Partial Public Class frmServer
         End Try
     End Sub
 
+#Region "Backup and restore"
+    Private Const BackupTaskFull As String = "MelranexSB Full Backup"
+    Private Const BackupTaskIncremental As String = "MelranexSB Incremental Backup"
+
+    Private Function ChooseFolder(ByVal current As String) As String
+        Using d As New FolderBrowserDialog With {.SelectedPath = current}
+            Return If(d.ShowDialog(Me) = DialogResult.OK, d.SelectedPath, current)
+        End Using
+    End Function
+
+    Private Sub btnBrowLoc_Click(sender As Object, e As EventArgs) Handles btnBrowLoc.Click
+        txtBackupLoc.Text = ChooseFolder(txtBackupLoc.Text)
+    End Sub
+
+    Private Sub btnBrowSche_Click(sender As Object, e As EventArgs) Handles btnBrowSche.Click
+        txtBackupSchLoc.Text = ChooseFolder(txtBackupSchLoc.Text)
+        txtBackupSchLoc_Validating(txtBackupSchLoc, New System.ComponentModel.CancelEventArgs)
+    End Sub
+
+    ''' <summary>The scheduled backups' folder, where dvScheduleBackup.exe reads it; a folder that is not there is refused.</summary>
+    Private Sub txtBackupSchLoc_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles txtBackupSchLoc.Validating
+        If txtBackupSchLoc.Text.Trim = "" Then Exit Sub
+        If Not IO.Directory.Exists(txtBackupSchLoc.Text.Trim) Then
+            XtraMessageBox.Show(Message("BR42"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            e.Cancel = True
+            Exit Sub
+        End If
+        Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("schBackupLocation", txtBackupSchLoc.Text.Trim)
+    End Sub
+
+    Private Sub spSchBackUp_EditValueChanged(sender As Object, e As EventArgs) Handles spSchBackUp.EditValueChanged
+        Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("SPLITSCHBACKUP", CInt(spSchBackUp.EditValue))
+    End Sub
+
+    ''' <summary>
+    ''' Back up now: a full backup of the database into "Melranex backup (date)\Full" under the chosen folder, split
+    ''' over the set number of files named by its date (and _1, _2 ...), the names Restore takes.
+    ''' </summary>
+    Private Sub btnBackup_Click(sender As Object, e As EventArgs) Handles btnBackup.Click
+        Dim location As String = txtBackupLoc.Text.Trim.TrimEnd("\"c, "/"c)
+        If location = "" OrElse Not IO.Directory.Exists(location) Then
+            XtraMessageBox.Show(Message("BR42"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Exit Sub
+        End If
+        Dim stamp As String = Format(Now, "dd-MMM-yyyy HH.mm")
+        Dim folder As String = location & "\" & mainFolderName & stamp & "\" & fullFoldername
+        visibility("BACKUP", True, False)
+        Try
+            IO.Directory.CreateDirectory(folder)
+            Dim server As New Microsoft.SqlServer.Management.Smo.Server(New Microsoft.SqlServer.Management.Common.ServerConnection(sqlInstanceName, dbUserName, SApwd))
+            bk = New Backup With {.Action = BackupActionType.Database, .Database = DBName, .Initialize = True}
+            For i As Integer = 0 To Math.Max(1, CInt(spSplitCount.Value)) - 1
+                bk.Devices.Add(New BackupDeviceItem(folder & "\" & stamp & If(i = 0, "", "_" & i) & ".bak", DeviceType.File))
+            Next
+            bk.SqlBackup(server)
+            Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("Full_backuplocation", bk.Devices(0).Name)
+            Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("backupflag", "manual")
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+            visibility("BACKUP", False, False)
+            XtraMessageBox.Show(Message("BR44"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Exit Sub
+        End Try
+        visibility("BACKUP", False, False)
+    End Sub
+
+    ''' <summary>
+    ''' Schedules the full (weekly, Sunday) or incremental (Monday to Saturday) backup as setup does: a task that runs
+    ''' dvScheduleBackup.exe with \F or \I at 10 PM.
+    ''' </summary>
+    Private Sub ScheduleBackup(ByVal name As String, ByVal days As Microsoft.Win32.TaskScheduler.DaysOfTheWeek, ByVal arg As String)
+        Try
+            If txtBackupSchLoc.Text.Trim <> "" Then Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("schBackupLocation", txtBackupSchLoc.Text.Trim)
+            Dim service As New Microsoft.Win32.TaskScheduler.TaskService()
+            Dim def As Microsoft.Win32.TaskScheduler.TaskDefinition = service.NewTask()
+            def.RegistrationInfo.Description = name
+            Dim wk As New Microsoft.Win32.TaskScheduler.WeeklyTrigger(days) With {.StartBoundary = Date.Today.AddHours(22), .WeeksInterval = 1}
+            def.Triggers.Add(wk)
+            def.Actions.Add(New Microsoft.Win32.TaskScheduler.ExecAction("""" & Application.StartupPath & "\dvScheduleBackup.exe" & """", arg))
+            service.RootFolder.RegisterTaskDefinition(name, def, Microsoft.Win32.TaskScheduler.TaskCreation.CreateOrUpdate, Nothing, Nothing, Microsoft.Win32.TaskScheduler.TaskLogonType.InteractiveToken, Nothing)
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+        defaultSettingBackup()
+    End Sub
+
+    Private Sub btnFullbackup_Click(sender As Object, e As EventArgs) Handles btnFullbackup.Click
+        ScheduleBackup(BackupTaskFull, Microsoft.Win32.TaskScheduler.DaysOfTheWeek.Sunday, "\F")
+    End Sub
+
+    Private Sub brnIncBackup_Click(sender As Object, e As EventArgs) Handles brnIncBackup.Click
+        ScheduleBackup(BackupTaskIncremental, Microsoft.Win32.TaskScheduler.DaysOfTheWeek.Monday Or Microsoft.Win32.TaskScheduler.DaysOfTheWeek.Tuesday Or Microsoft.Win32.TaskScheduler.DaysOfTheWeek.Wednesday Or Microsoft.Win32.TaskScheduler.DaysOfTheWeek.Thursday Or Microsoft.Win32.TaskScheduler.DaysOfTheWeek.Friday Or Microsoft.Win32.TaskScheduler.DaysOfTheWeek.Saturday, "\I")
+    End Sub
+
+    Private Sub RemoveBackupTask(ByVal name As String)
+        Try
+            Dim service As New Microsoft.Win32.TaskScheduler.TaskService()
+            If service.GetTask(name) IsNot Nothing Then service.RootFolder.DeleteTask(name, True)
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+        defaultSettingBackup()
+    End Sub
+
+    Private Sub btnCancelMain_Click(sender As Object, e As EventArgs) Handles btnCancelMain.Click
+        RemoveBackupTask(BackupTaskFull)
+    End Sub
+
+    Private Sub btnIncreCancel_Click(sender As Object, e As EventArgs) Handles btnIncreCancel.Click
+        RemoveBackupTask(BackupTaskIncremental)
+    End Sub
+
+    Private Sub hypLnkBackupWarning_OpenLink(sender As Object, e As DevExpress.XtraEditors.Controls.OpenLinkEventArgs) Handles hypLnkBackupWarning.OpenLink
+        e.Handled = True
+        Using f As New FrmBackupWarning
+            f.ShowDialog(Me)
+        End Using
+    End Sub
+
+    ''' <summary>Restore: a folder of backups; its sets ("Melranex backup (date)") are offered, newest first.</summary>
+    Private Sub btnBrowseLocation_Click(sender As Object, e As EventArgs) Handles btnBrowseLocation.Click
+        txtRestoreLocation.Text = ChooseFolder(txtRestoreLocation.Text)
+        cmbFullRestoreFile.Properties.Items.Clear()
+        cmbIncRestoreFile.Properties.Items.Clear()
+        If Not IO.Directory.Exists(txtRestoreLocation.Text) Then Exit Sub
+        For Each d As IO.DirectoryInfo In New IO.DirectoryInfo(txtRestoreLocation.Text).GetDirectories(mainFolderName & "*").OrderByDescending(Function(x) x.CreationTime)
+            If IO.Directory.Exists(d.FullName & "\" & fullFoldername) Then cmbFullRestoreFile.Properties.Items.Add(d.Name.Substring(mainFolderName.Length))
+        Next
+    End Sub
+
+    ''' <summary>A set's incremental backups ("Increment backup (date)"), to restore up to one of them.</summary>
+    Private Sub cmbFullRestoreFile_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbFullRestoreFile.SelectedIndexChanged
+        cmbIncRestoreFile.Properties.Items.Clear()
+        cmbIncRestoreFile.Text = ""
+        Dim setPath As String = txtRestoreLocation.Text & "\" & mainFolderName & cmbFullRestoreFile.Text
+        If Not IO.Directory.Exists(setPath) Then Exit Sub
+        For Each d As IO.DirectoryInfo In New IO.DirectoryInfo(setPath).GetDirectories("Increment backup *")
+            cmbIncRestoreFile.Properties.Items.Add(d.Name.Substring("Increment backup".Length + 1))
+        Next
+        btnRestore.Enabled = True
+    End Sub
+
+    ''' <summary>
+    ''' Restores the chosen set: its full backup, or with an incremental chosen the full one and that increment
+    ''' (restoreincdocs, through the safe point). The database is then reached anew.
+    ''' </summary>
+    Private Sub btnRestore_Click(sender As Object, e As EventArgs) Handles btnRestore.Click
+        If cmbFullRestoreFile.Text = "" Then Exit Sub
+        Dim setPath As String = txtRestoreLocation.Text & "\" & mainFolderName & cmbFullRestoreFile.Text
+        exception_flag = False
+        visibility("RESTORE", True, False)
+        Try
+            Stop_Service(Service.All, True)
+            If cmbIncRestoreFile.Text = "" Then
+                srvconnection()
+                restorefulldb(setPath)
+            Else
+                incdate = cmbIncRestoreFile.Text
+                restoreincdocs(setPath)
+            End If
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+        Finally
+            visibility("RESTORE", False, False)
+            Start_Service(Service.All)
+            objDB = New DBOperation.clsSQLDBOperation(connectionString)
+        End Try
+    End Sub
+#End Region
+
     ''' <summary>
     ''' Returns True when either the full or the incremental backup task exists. On an exception it
     ''' logs and returns the Boolean default, False.

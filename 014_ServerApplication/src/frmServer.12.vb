@@ -85,7 +85,7 @@ Partial Public Class frmServer
             Dim ls As ArrayList = RemoveInvalidFilesFromBackupLoaction(di.GetFiles())
             For i As Integer = 0 To ls.Count - 1
 
-                bckDeviceItem = New Microsoft.SqlServer.Management.Smo.BackupDeviceItem(ls(i), Microsoft.SqlServer.Management.Smo.DeviceType.File)
+                bckDeviceItem = New Microsoft.SqlServer.Management.Smo.BackupDeviceItem(ls(i).ToString(), Microsoft.SqlServer.Management.Smo.DeviceType.File)
                 rs.Devices.Add(bckDeviceItem)
             Next
             rs.Database = DBName
@@ -490,7 +490,7 @@ Partial Public Class frmServer
         Dim alFileList As New ArrayList
         Try
             For i As Integer = 0 To filename.Length - 1
-                Dim strfileName As String = filename(i).ToString.Split("\").Last
+                Dim strfileName As String = filename(i).ToString.Split("\"c, "/"c).Last
                 If strfileName.ToUpper.EndsWith(".BAK") Then
                     Dim strLen As Integer = strfileName.Length
                     If (strLen = 21 Or strLen = 23 Or strLen = 24) And strfileName.Split(" "c).Length - 1 = 1 And strfileName.Split("-"c).Length - 1 = 2 And strfileName.Split("."c).Length - 1 = 2 Then

@@ -163,6 +163,46 @@ Public Class OperationsTests
         f.Dispose()
     End Sub
 
+    ' 5. Backup and restore: "Back up now" writes the set through the SQL stand-in; Restore lists it and brings the
+    ' database back to it.
+    <Fact>
+    Public Sub BackupNowThenRestoreBringsTheDatabaseBack()
+        M("sqlInstanceName") = "127.0.0.1," & SqlServerFixture.Port
+        M("DBName") = "DVSB"
+        M("dbUserName") = "sa"
+        M("SApwd") = "x"
+        M("DVsa") = "x"
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "dvsb-backup-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        Exec("INSERT INTO PROFILE (PROFILEID,PROFILENAME) VALUES ('PR0001','Kept')")
+        Dim f As frmServer = Open()
+        C(Of TextEdit)(f, "txtBackupLoc").Text = dir
+        Using b As New Boxes
+            Click(f, "btnBackup")
+            b.Dispose()
+            Assert.Empty(b.Texts)
+        End Using
+        Dim files As String() = IO.Directory.GetFiles(dir, "*.bak", IO.SearchOption.AllDirectories)
+        Assert.Single(files)
+        Assert.Equal(files(0), CStr(Registry.LocalMachine.OpenSubKey(ServerKey).GetValue("Full_backuplocation")).Replace("\", "/"))
+        Exec("INSERT INTO PROFILE (PROFILEID,PROFILENAME) VALUES ('PR0002','Later')")
+        C(Of TextEdit)(f, "txtRestoreLocation").Text = dir
+        Using b As New Boxes(Sub(d) FindAll(Of Button)(d).First(Function(x) x.Text.Replace("&", "") = "OK").PerformClick())
+            Click(f, "btnBrowseLocation")
+        End Using
+        Dim sets As ComboBoxEdit = C(Of ComboBoxEdit)(f, "cmbFullRestoreFile")
+        Assert.Equal(1, sets.Properties.Items.Count)
+        sets.SelectedIndex = 0
+        Using b As New Boxes
+            Click(f, "btnRestore")
+            b.Dispose()
+            Assert.Empty(b.Texts)
+        End Using
+        Assert.Equal({"Kept"}, CType(M("objDB"), DBOperation.clsSQLDBOperation).cmdDataTable("SELECT PROFILENAME FROM PROFILE").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
+        f.Dispose()
+        IO.Directory.Delete(dir, True)
+    End Sub
+
     ' 6. Audit trail: the query lists the chosen user's events.
     <Fact>
     Public Sub AuditQueryListsTheChosenUsersEvents()
