@@ -599,7 +599,7 @@ Partial Public Class frmServer
 
     ''' <summary>
     ''' Restores the chosen set: its full backup, or with an incremental chosen the full one and that increment
-    ''' (restoreincdocs, through the safe point). The database is then reached anew.
+    ''' (restoreincdocs, through the safe point, which stops and starts the services). The database is then reached anew.
     ''' </summary>
     Private Sub btnRestore_Click(sender As Object, e As EventArgs) Handles btnRestore.Click
         If cmbFullRestoreFile.Text = "" Then Exit Sub
@@ -607,9 +607,7 @@ Partial Public Class frmServer
         exception_flag = False
         visibility("RESTORE", True, False)
         Try
-            Stop_Service(Service.All, True)
             If cmbIncRestoreFile.Text = "" Then
-                srvconnection()
                 restorefulldb(setPath)
             Else
                 incdate = cmbIncRestoreFile.Text
@@ -619,7 +617,6 @@ Partial Public Class frmServer
             WriteLogServer(ex.ToString)
         Finally
             visibility("RESTORE", False, False)
-            Start_Service(Service.All)
             objDB = New DBOperation.clsSQLDBOperation(connectionString)
         End Try
     End Sub

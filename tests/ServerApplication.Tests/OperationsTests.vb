@@ -171,7 +171,8 @@ Public Class OperationsTests
         M("DBName") = "DVSB"
         M("dbUserName") = "sa"
         M("SApwd") = "x"
-        M("DVsa") = "x"
+        fx.SetRegistry(Registry.LocalMachine, ServerKey, "Full_backuplocation", "")
+        fx.SetRegistry(Registry.LocalMachine, ServerKey, "backupflag", "")
         Dim dir As String = Path.Combine(Path.GetTempPath(), "dvsb-backup-" & Guid.NewGuid.ToString("N"))
         IO.Directory.CreateDirectory(dir)
         Exec("INSERT INTO PROFILE (PROFILEID,PROFILENAME) VALUES ('PR0001','Kept')")
