@@ -719,6 +719,24 @@ Partial Public Class frmServer
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Optimize every: the interval (daily, weekly, monthly as 1, 7 or 30 days) from today, stored where
+    ''' ProcessOptimizationAlert reads it, and the optimization alert put on that due date.
+    ''' </summary>
+    Private Sub cmbOptInterval_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbOptInterval.SelectedIndexChanged
+        Try
+            If cmbOptInterval.SelectedIndex < 0 Then Exit Sub
+            Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True)
+            key.SetValue("optimizeDays", CStr({1, 7, 30}(cmbOptInterval.SelectedIndex)))
+            key.SetValue("optimize", Format(Date.Today, "MM/dd/yyyy"))
+            Dim exists As Boolean = CInt(objDB.cmdExecuteScalar("SELECT COUNT(*) FROM EMAILALERTFREQUENCY WHERE EMAILALERTID='OP00000001'", True)) > 0
+            ProcessOptimizationAlert(If(exists, AlertOperation.Update, AlertOperation.Insert))
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
     Private Sub cmdReload_Click(sender As Object, e As EventArgs) Handles cmdReload.Click
         FillDocTypes()
     End Sub

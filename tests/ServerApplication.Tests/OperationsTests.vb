@@ -275,4 +275,20 @@ Public Class OperationsTests
         Assert.IsType(Of ucProxySettings)(P(Of Control)(f, "tpProxySetting").Controls.Cast(Of Control).Single)
         f.Dispose()
     End Sub
+
+    ' 4. Optimize every: the interval is stored and the optimization alert put once, then moved.
+    <Fact>
+    Public Sub OptimizationIntervalPutsAndMovesTheAlert()
+        fx.SetRegistry(Registry.LocalMachine, ServerKey, "optimizeDays", "")
+        fx.SetRegistry(Registry.LocalMachine, ServerKey, "optimize", "")
+        Exec("DELETE FROM EMAILALERTFREQUENCY WHERE EMAILALERTID='OP00000001'")
+        Dim f As frmServer = Open()
+        Dim interval As ComboBoxEdit = C(Of ComboBoxEdit)(f, "cmbOptInterval")
+        interval.SelectedIndex = 1
+        Assert.Equal("7", CStr(Registry.LocalMachine.OpenSubKey(ServerKey).GetValue("optimizeDays")))
+        Assert.Equal(7, CInt(SqlServerFixture.Scalar("SELECT FREQUENCYDAY FROM EMAILALERTFREQUENCY WHERE EMAILALERTID='OP00000001'")))
+        interval.SelectedIndex = 2
+        Assert.Equal("1 30", CStr(SqlServerFixture.Scalar("SELECT CAST(COUNT(*) AS VARCHAR(5)) + ' ' + CAST(MAX(FREQUENCYDAY) AS VARCHAR(5)) FROM EMAILALERTFREQUENCY WHERE EMAILALERTID='OP00000001'")))
+        f.Dispose()
+    End Sub
 End Class
