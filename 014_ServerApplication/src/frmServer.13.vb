@@ -737,6 +737,31 @@ Partial Public Class frmServer
         End Try
     End Sub
 
+    ''' <summary>Themes: a row picked with the mouse or Enter is taken and the list closes.</summary>
+    Private Sub gvThemes_MouseUp(sender As Object, e As MouseEventArgs) Handles gvThemes.MouseUp
+        If gvThemes.FocusedRowHandle < 0 Then Exit Sub
+        popUpConThemes.EditValue = gvThemes.GetFocusedRowCellValue("SkinName")
+        popUpConThemes.ClosePopup()
+    End Sub
+
+    Private Sub gvThemes_KeyDown(sender As Object, e As KeyEventArgs) Handles gvThemes.KeyDown
+        If e.KeyCode = Keys.Enter Then gvThemes_MouseUp(sender, Nothing)
+    End Sub
+
+    ''' <summary>The chosen theme is applied and kept where the start reads it (the Server key's Skin).</summary>
+    Private Sub popUpConThemes_Closed(sender As Object, e As DevExpress.XtraEditors.Controls.ClosedEventArgs) Handles popUpConThemes.Closed
+        Try
+            Dim rows As DataRow() = dtskin.Select("SkinName = '" & CStr(popUpConThemes.EditValue).Replace("'", "''") & "'")
+            If rows.Length = 0 Then Exit Sub
+            strskinname = CStr(rows(0)("ActualSkinName"))
+            Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("Skin", strskinname)
+            SetThreadSkin()
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
     Private Sub cmdReload_Click(sender As Object, e As EventArgs) Handles cmdReload.Click
         FillDocTypes()
     End Sub

@@ -216,6 +216,11 @@ Partial Public Class frmServer
     End Sub
     Private Sub InitSkins()
         Try
+            If dtskin.Columns.Count = 0 Then
+                dtskin.Columns.Add("SkinImg", GetType(Image))
+                dtskin.Columns.Add("SkinName", GetType(String))
+                dtskin.Columns.Add("ActualSkinName", GetType(String))
+            End If
             ' One hidden button is reused for every preview. Changing its skin style before each
             ' GetSkinImage call decides which skin gets painted.
             Dim btn As SimpleButton = New SimpleButton()

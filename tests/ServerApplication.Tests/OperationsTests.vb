@@ -273,6 +273,15 @@ Public Class OperationsTests
         Assert.Equal(C(Of CheckEdit)(f, "chkMsofficeSaveOverride").Checked.ToString.ToUpper, CStr(SqlServerFixture.Scalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='MSOFFICESAVEOVERRIDE'")))
         C(Of DevExpress.XtraTab.XtraTabControl)(f, "tcServer").SelectedTabPage = P(Of DevExpress.XtraTab.XtraTabPage)(f, "tpProxySetting")
         Assert.IsType(Of ucProxySettings)(P(Of Control)(f, "tpProxySetting").Controls.Cast(Of Control).Single)
+        ' A theme picked in the list is kept for the next start.
+        fx.SetRegistry(Registry.LocalMachine, ServerKey, "Skin", "")
+        Dim themes As PopupContainerEdit = C(Of PopupContainerEdit)(f, "popUpConThemes")
+        themes.ShowPopup()
+        Dim gv As DevExpress.XtraGrid.Views.Grid.GridView = P(Of DevExpress.XtraGrid.Views.Grid.GridView)(f, "gvThemes")
+        gv.FocusedRowHandle = 0
+        GetType(frmServer).GetMethod("gvThemes_MouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {gv, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)})
+        Assert.False(themes.IsPopupOpen)
+        Assert.Equal(CStr(gv.GetRowCellValue(0, "ActualSkinName")), CStr(Registry.LocalMachine.OpenSubKey(ServerKey).GetValue("Skin")))
         f.Dispose()
     End Sub
 
