@@ -153,9 +153,13 @@ Partial Public Class frmServer
         End Try
     End Sub
 
-    ''' <summary>The Others tab's shortcuts and the logged-in count's Details go to their nodes of the tree.</summary>
-    Private Sub Shortcut_Click(sender As Object, e As EventArgs) Handles Services.Click, SimpleButton4.Click, SimpleButton5.Click
+    ''' <summary>
+    ''' The Others tab's shortcuts, the logged-in count's Details and Retention's Open (the delete and archive
+    ''' policies) go to their nodes of the tree.
+    ''' </summary>
+    Private Sub Shortcut_Click(sender As Object, e As EventArgs) Handles Services.Click, SimpleButton4.Click, SimpleButton5.Click, cmdRetentionOpen.Click
         Dim caption As String = My.Resources.frmServer_trvLeft_Node1
+        If sender Is cmdRetentionOpen Then caption = My.Resources.frmServer_trvLeft_Node51
         If sender Is SimpleButton4 Then caption = My.Resources.frmServer_trvLeft_Node4
         If sender Is SimpleButton5 Then caption = My.Resources.frmServer_trvLeft_Node5
         If sender Is hlDetails Then caption = My.Resources.frmServer_trvLeft_Node45
