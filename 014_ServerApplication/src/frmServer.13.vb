@@ -605,7 +605,7 @@ Partial Public Class frmServer
 #Region "Others, full-text search, help and proxy"
     ''' <summary>
     ''' A tab's settings as it is opened: the Proxy Setting tab hosts ucProxySettings (built once),
-    ''' the Others tab shows the stored options.
+    ''' the Others tab shows the stored options, User Connections the users logged in.
     ''' </summary>
     Private Sub tcServer_SelectedPageChanged(sender As Object, e As DevExpress.XtraTab.TabPageChangedEventArgs) Handles tcServer.SelectedPageChanged
         Try
@@ -613,6 +613,8 @@ Partial Public Class frmServer
                 tpProxySetting.Controls.Add(New ucProxySettings With {.Dock = DockStyle.Fill})
             ElseIf e.Page Is tpOthers Then
                 LoadOtherSettings()
+            ElseIf e.Page Is tpClient Then
+                FillConnectedClients()
             End If
         Catch ex As Exception
             WriteLogServer(ex.ToString)
@@ -760,6 +762,33 @@ Partial Public Class frmServer
             WriteLogServer(ex.ToString)
             If Show_Error Then MessageBox.Show(ex.ToString)
         End Try
+    End Sub
+
+    ''' <summary>User Connections: the users logged in now, with their computers.</summary>
+    Private Sub FillConnectedClients()
+        Try
+            gdUserList.DataSource = objDB.cmdDataTable("SELECT USERID, USERNAME, COMPUTERNAME FROM USERMASTER WHERE LOGIN = 1 ORDER BY USERNAME")
+            lblConnectedUserCntAns.Text = CStr(gvUserList.RowCount)
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub btnRefreshUser_Click(sender As Object, e As EventArgs) Handles btnRefreshUser.Click
+        FillConnectedClients()
+    End Sub
+
+    ''' <summary>Ends the chosen user's connection: the login flag goes off, as when the services stop.</summary>
+    Private Sub btnDelete_Click(sender As Object, e As EventArgs) Handles btnDelete.Click
+        Try
+            If gvUserList.FocusedRowHandle < 0 Then Exit Sub
+            objDB.cmdExecuteNonQuery("UPDATE USERMASTER SET LOGIN = 0 WHERE USERID = @USERID", New ArrayList From {"USERID"}, New ArrayList From {CStr(gvUserList.GetFocusedRowCellValue("USERID"))})
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+        FillConnectedClients()
     End Sub
 
     Private Sub cmdReload_Click(sender As Object, e As EventArgs) Handles cmdReload.Click

@@ -285,6 +285,21 @@ Public Class OperationsTests
         f.Dispose()
     End Sub
 
+    ' 8. User Connections: the tab lists the users logged in; Delete ends the chosen one's connection.
+    <Fact>
+    Public Sub ConnectionsListLoggedInUsersAndDeleteEndsOne()
+        Exec("UPDATE USERMASTER SET LOGIN = 1, COMPUTERNAME = 'pc-mia' WHERE USERID = 'UR0002'")
+        Dim f As frmServer = Open()
+        C(Of DevExpress.XtraTab.XtraTabControl)(f, "tcServer").SelectedTabPage = P(Of DevExpress.XtraTab.XtraTabPage)(f, "tpClient")
+        Dim gv As DevExpress.XtraGrid.Views.Grid.GridView = P(Of DevExpress.XtraGrid.Views.Grid.GridView)(f, "gvUserList")
+        Assert.Equal({"mia/pc-mia"}, Enumerable.Range(0, gv.RowCount).Select(Function(i) CStr(gv.GetRowCellValue(i, "USERNAME")) & "/" & CStr(gv.GetRowCellValue(i, "COMPUTERNAME"))))
+        gv.FocusedRowHandle = 0
+        Click(f, "btnDelete")
+        Assert.Equal(0, gv.RowCount)
+        Assert.False(CBool(SqlServerFixture.Scalar("SELECT LOGIN FROM USERMASTER WHERE USERID = 'UR0002'")))
+        f.Dispose()
+    End Sub
+
     ' 4. Optimize every: the interval is stored and the optimization alert put once, then moved.
     <Fact>
     Public Sub OptimizationIntervalPutsAndMovesTheAlert()
