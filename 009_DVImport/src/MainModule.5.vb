@@ -125,6 +125,7 @@ Partial Public Module MainModule
 
     Public Enum FooterType
         NoFooter = 0
+        HasNoFooter = 0
         PrimaryFooter = 1
         DiffFirstPageDiffOddEven = 2
         DiffOddEven = 3

@@ -125,7 +125,7 @@ Partial Public Class frmAddFileFolder
                 Exit Sub
             End If
 
-            If FileFolderRight(strParentID, RIGHT.NEWFILE, Nothing) = True Then
+            If FileFolderRight(strParentID, MainModule.RIGHT.NEWFILE, Nothing) = True Then
                 cmdPath.Text = strParentPath
                 cmdPath.ToolTip = cmdPath.Text
                 ' The profile lookup is cleared only on the first pick, while no parent path is

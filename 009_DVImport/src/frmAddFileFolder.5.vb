@@ -221,7 +221,7 @@ Partial Public Class frmAddFileFolder
         Try
             ' If the rights check throws, nothing is returned, so the function gives False, the
             ' Boolean default.
-            If FileFolderRight(strFolderHeader, RIGHT.NEWFILE, Nothing) Then
+            If FileFolderRight(strFolderHeader, MainModule.RIGHT.NEWFILE, Nothing) Then
                 Return True
             Else
                 Return False

@@ -54,7 +54,7 @@ Partial Public Class frmAddFileFolder
                         ' PATH. The query is deferred. Every Count and (0) below runs it again
                         ' against the current FILEDETAILS rows, so edits made further down are
                         ' seen by later reads of drFIleDets.
-                        Dim drFIleDets = (From n In dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where n.Item("SOURCEPATHFF") = drItem.Item("PATH") Select n)
+                        Dim drFIleDets = (From n In PropProf.dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where n.Item("SOURCEPATHFF") = drItem.Item("PATH") Select n)
                         If drFIleDets.Count > 0 Then
                             drCont.Item("NOTES") = drFIleDets(0)("DOCNOTES")
                             drCont.Item("FILEDESC") = drFIleDets(0)("DESC")
@@ -76,13 +76,13 @@ Partial Public Class frmAddFileFolder
                                 ' Only the first '>'-separated segment of GetPath's result is
                                 ' tested. If it contains FALSE, the root is built from the profile
                                 ' property mapped to BASLOC instead of from DYNPATH alone.
-                                Dim strChildFPath As String = GetPath(Path.GetFileName(drFIleDets(0).Item("FOLDERPATH")), "N")
+                                Dim strChildFPath As String = GetPath(IO.Path.GetFileName(drFIleDets(0).Item("FOLDERPATH")), "N")
                                 Dim strSplitPth() As String = strChildFPath.Split(CChar(">"))
                                 Dim blnRootHasPath As Boolean = True
                                 Dim strRootPath As String
                                 If strSplitPth(0).Contains("FALSE") Then
                                     blnRootHasPath = False
-                                    Dim drRootProp = dtProfPropMap.Select("MAPPEDTO='BASLOC'")
+                                    Dim drRootProp = PropProf.dtProfPropMap.Select("MAPPEDTO='BASLOC'")
                                     ' If no BASLOC mapping exists, strRootPath stays Nothing. VB
                                     ' concatenation treats Nothing as an empty string, so the
                                     ' FOLDERPATH parameter below becomes just "\".
@@ -111,7 +111,7 @@ Partial Public Class frmAddFileFolder
                                 ' otherwise it is sent as DBNull.
                                 If blnRootHasPath = True Then
                                     arrCrtFoldColNames.Add("FOLDERID")
-                                    arrCrtFoldColVals.Add(Path.GetFileName(drFIleDets(0).Item("FOLDERPATH")) & "\")
+                                    arrCrtFoldColVals.Add(IO.Path.GetFileName(drFIleDets(0).Item("FOLDERPATH")) & "\")
                                     arrCrtFoldColSizes.Add(1)
                                     arrCrtFoldColTypes.Add(SqlDbType.Char)
                                     arrCrtFoldCoTypeSizes.Add(10)
@@ -172,7 +172,7 @@ Partial Public Class frmAddFileFolder
                                 ' later SOURCE row with the same PATH from calling
                                 ' CREATEFOLDERPATH again. That row reaches the BLNDYNPATH branch
                                 ' instead and, if the flag is set, reuses this path.
-                                Dim drCopyFFs = (From n In dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where n.Item("PATH") = drItem.Item("PATH") Select n)
+                                Dim drCopyFFs = (From n In PropProf.dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where n.Item("PATH") = drItem.Item("PATH") Select n)
                                 If drCopyFFs.Count > 0 Then
                                     For Each dr2Upd As DataRow In drCopyFFs
                                         dr2Upd("DYNPATH") = ""
@@ -180,7 +180,7 @@ Partial Public Class frmAddFileFolder
                                     Next
                                     ' AcceptChanges marks the edited rows Unchanged, so these
                                     ' rewrites do not appear as pending changes in FILEDETAILS.
-                                    dsFl_Prof.Tables("FILEDETAILS").AcceptChanges()
+                                    PropProf.dsFl_Prof.Tables("FILEDETAILS").AcceptChanges()
                                 End If
                             ElseIf drFIleDets(0)("BLNDYNPATH") = True Then
                                 ' With no DYNPATH left, a set BLNDYNPATH takes the stored
@@ -221,13 +221,13 @@ Partial Public Class frmAddFileFolder
                                 Dim arrFoldRetvals As New ArrayList
                                 Dim arrFoldColTypes As New ArrayList
                                 Dim arrFoldCoTypeSizes As New ArrayList
-                                Dim strChildFPath As String = GetPath(Path.GetFileName(drFIleDets(0).Item("FOLDERPATH")), "N")
+                                Dim strChildFPath As String = GetPath(IO.Path.GetFileName(drFIleDets(0).Item("FOLDERPATH")), "N")
                                 Dim strSplitPth() As String = strChildFPath.Split(CChar(">"))
                                 Dim blnRootHasPath As Boolean = True
                                 Dim strRootPath As String
                                 If strSplitPth(0).Contains("FALSE") Then
                                     blnRootHasPath = False
-                                    Dim drRootProp = dtProfPropMap.Select("MAPPEDTO='BASLOC'")
+                                    Dim drRootProp = PropProf.dtProfPropMap.Select("MAPPEDTO='BASLOC'")
                                     If drRootProp.Count > 0 Then
                                         strRootPath = drRootProp(0).Item("FORMATNAME").ToString & "\" & drFIleDets(0).Item("DYNPATH")
                                     End If
@@ -246,7 +246,7 @@ Partial Public Class frmAddFileFolder
                                 arrFoldCoTypeSizes.Add(255)
                                 If blnRootHasPath = True Then
                                     arrFoldColNames.Add("FOLDERID")
-                                    arrFoldColVals.Add(Path.GetFileName(drFIleDets(0).Item("FOLDERPATH")) & "\")
+                                    arrFoldColVals.Add(IO.Path.GetFileName(drFIleDets(0).Item("FOLDERPATH")) & "\")
                                     arrFoldColSizes.Add(1)
                                     arrFoldColTypes.Add(SqlDbType.Char)
                                     arrFoldCoTypeSizes.Add(10)
@@ -291,13 +291,13 @@ Partial Public Class frmAddFileFolder
                                 objDB.storeProcedureNonQuery("CREATEFOLDERPATH", arrFoldColNames, arrFoldColVals, arrFoldColSizes, arrFoldRetvals, arrFoldColTypes, arrFoldCoTypeSizes)
                                 Dim strFoldParentFPIDPath As String = arrFoldRetvals(0).ToString
                                 drStr.Item("DESTINATIONFOLDERPATH") = strFoldParentFPIDPath
-                                Dim drCopyFFs = (From n In dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where n.Item("PATH") = drItem.Item("PATH") Select n)
+                                Dim drCopyFFs = (From n In PropProf.dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where n.Item("PATH") = drItem.Item("PATH") Select n)
                                 If drCopyFFs.Count > 0 Then
                                     For Each dr2Upd As DataRow In drCopyFFs
                                         dr2Upd("DYNPATH") = ""
                                         dr2Upd("FOLDERPATH") = strFoldParentFPIDPath
                                     Next
-                                    dsFl_Prof.Tables("FILEDETAILS").AcceptChanges()
+                                    PropProf.dsFl_Prof.Tables("FILEDETAILS").AcceptChanges()
                                 End If
                             ElseIf drFIleDets(0)("BLNDYNPATH") = True Then
                                 drStr.Item("DESTINATIONFOLDERPATH") = drFIleDets(0)("FOLDERPATH")
@@ -372,7 +372,7 @@ Partial Public Class frmAddFileFolder
                         drCont.Item("SFILEPATH") = drItem("PATH").ToString
                         drCont.Item("DESTINATIONFILEPATH") = strFullParentIDPath.ToString
                         drCont.Item("FILEFOLDER") = drItem("FILEFOLDER").ToString
-                        Dim drFIleDet = (From N In dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where N.Item("PATH") = drItem.Item("PATH") Select N)
+                        Dim drFIleDet = (From N In PropProf.dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where N.Item("PATH") = drItem.Item("PATH") Select N)
                         If drFIleDet.Count > 0 Then
                             drCont.Item("NOTES") = drFIleDet(0)("DOCNOTES")
                             drCont.Item("FILEDESC") = drFIleDet(0)("DESC")
@@ -394,13 +394,13 @@ Partial Public Class frmAddFileFolder
                                 Dim arrCrtRetvals As New ArrayList
                                 Dim arrCrtFoldColTypes As New ArrayList
                                 Dim arrCrtFoldCoTypeSizes As New ArrayList
-                                Dim strChildFPath As String = GetPath(Path.GetFileName(drFIleDet(0).Item("FOLDERPATH")), "N")
+                                Dim strChildFPath As String = GetPath(IO.Path.GetFileName(drFIleDet(0).Item("FOLDERPATH")), "N")
                                 Dim strSplitPth() As String = strChildFPath.Split(CChar(">"))
                                 Dim blnRootHasPath As Boolean = True
                                 Dim strRootPath As String
                                 If strSplitPth(0).Contains("FALSE") Then
                                     blnRootHasPath = False
-                                    Dim drRootProp = dtProfPropMap.Select("MAPPEDTO='BASLOC'")
+                                    Dim drRootProp = PropProf.dtProfPropMap.Select("MAPPEDTO='BASLOC'")
                                     If drRootProp.Count > 0 Then
                                         strRootPath = drRootProp(0).Item("FORMATNAME").ToString & "\" & drFIleDet(0).Item("DYNPATH")
                                     End If
@@ -420,7 +420,7 @@ Partial Public Class frmAddFileFolder
                                 arrCrtFoldCoTypeSizes.Add(255)
                                 If blnRootHasPath = True Then
                                     arrCrtFoldColNames.Add("FOLDERID")
-                                    arrCrtFoldColVals.Add(Path.GetFileName(drFIleDet(0).Item("FOLDERPATH")) & "\")
+                                    arrCrtFoldColVals.Add(IO.Path.GetFileName(drFIleDet(0).Item("FOLDERPATH")) & "\")
                                     arrCrtFoldColSizes.Add(1)
                                     arrCrtFoldColTypes.Add(SqlDbType.Char)
                                     arrCrtFoldCoTypeSizes.Add(10)
@@ -465,13 +465,13 @@ Partial Public Class frmAddFileFolder
                                 ' The created id path replaces both the default destination and
                                 ' any FOLDERPATH-based one for this row.
                                 drCont.Item("DESTINATIONFILEPATH") = strParentFPIDPath
-                                Dim drCopyFFs = (From n In dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where n.Item("PATH") = drItem.Item("PATH") Select n)
+                                Dim drCopyFFs = (From n In PropProf.dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where n.Item("PATH") = drItem.Item("PATH") Select n)
                                 If drCopyFFs.Count > 0 Then
                                     For Each dr2Upd As DataRow In drCopyFFs
                                         dr2Upd("DYNPATH") = ""
                                         dr2Upd("FOLDERPATH") = strParentFPIDPath
                                     Next
-                                    dsFl_Prof.Tables("FILEDETAILS").AcceptChanges()
+                                    PropProf.dsFl_Prof.Tables("FILEDETAILS").AcceptChanges()
                                 End If
 
                             ElseIf drFIleDet(0)("BLNDYNPATH") = True Then
@@ -540,7 +540,7 @@ Partial Public Class frmAddFileFolder
                         drStr.Item("DESTINATIONFOLDERPATH") = strFullParentIDPath.ToString
                         drStr.Item("FILEFOLDER") = drItem("FILEFOLDER").ToString
                         ' Plain folders match their details on PATH, like DF and FF files.
-                        Dim drFIleDetf = (From N In dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where N.Item("PATH") = drItem.Item("PATH") Select N)
+                        Dim drFIleDetf = (From N In PropProf.dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where N.Item("PATH") = drItem.Item("PATH") Select N)
                         If drFIleDetf.Count > 0 Then
                             drStr.Item("FOLDERDESC") = drFIleDetf(0)("DESC")
                             drStr.Item("SECTIONID") = drFIleDetf(0)("SECTION")
@@ -557,13 +557,13 @@ Partial Public Class frmAddFileFolder
                                 Dim arrFoldRetvals As New ArrayList
                                 Dim arrFoldColTypes As New ArrayList
                                 Dim arrFoldCoTypeSizes As New ArrayList
-                                Dim strChildFPath As String = GetPath(Path.GetFileName(drFIleDetf(0).Item("FOLDERPATH")), "N")
+                                Dim strChildFPath As String = GetPath(IO.Path.GetFileName(drFIleDetf(0).Item("FOLDERPATH")), "N")
                                 Dim strSplitPth() As String = strChildFPath.Split(CChar(">"))
                                 Dim blnRootHasPath As Boolean = True
                                 Dim strRootPath As String
                                 If strSplitPth(0).Contains("FALSE") Then
                                     blnRootHasPath = False
-                                    Dim drRootProp = dtProfPropMap.Select("MAPPEDTO='BASLOC'")
+                                    Dim drRootProp = PropProf.dtProfPropMap.Select("MAPPEDTO='BASLOC'")
                                     If drRootProp.Count > 0 Then
                                         strRootPath = drRootProp(0).Item("FORMATNAME").ToString & "\" & drFIleDetf(0).Item("DYNPATH")
                                     End If
@@ -582,7 +582,7 @@ Partial Public Class frmAddFileFolder
                                 arrFoldCoTypeSizes.Add(255)
                                 If blnRootHasPath = True Then
                                     arrFoldColNames.Add("FOLDERID")
-                                    arrFoldColVals.Add(Path.GetFileName(drFIleDetf(0).Item("FOLDERPATH")) & "\")
+                                    arrFoldColVals.Add(IO.Path.GetFileName(drFIleDetf(0).Item("FOLDERPATH")) & "\")
                                     arrFoldColSizes.Add(1)
                                     arrFoldColTypes.Add(SqlDbType.Char)
                                     arrFoldCoTypeSizes.Add(10)
@@ -627,13 +627,13 @@ Partial Public Class frmAddFileFolder
                                 ' then ends the loop before this folder row is added.
                                 Dim strFoldParentFPIDPath As String = arrFoldRetvals(0).ToString
                                 drStr.Item("DESTINATIONFOLDERPATH") = strFoldParentFPIDPath
-                                Dim drCopyFFs = (From n In dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where n.Item("PATH") = drItem.Item("PATH") Select n)
+                                Dim drCopyFFs = (From n In PropProf.dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where n.Item("PATH") = drItem.Item("PATH") Select n)
                                 If drCopyFFs.Count > 0 Then
                                     For Each dr2Upd As DataRow In drCopyFFs
                                         dr2Upd("DYNPATH") = ""
                                         dr2Upd("FOLDERPATH") = strFoldParentFPIDPath
                                     Next
-                                    dsFl_Prof.Tables("FILEDETAILS").AcceptChanges()
+                                    PropProf.dsFl_Prof.Tables("FILEDETAILS").AcceptChanges()
                                 End If
                             ElseIf drFIleDetf(0)("BLNDYNPATH") = True Then
                                 drStr.Item("DESTINATIONFOLDERPATH") = drFIleDetf(0)("FOLDERPATH")

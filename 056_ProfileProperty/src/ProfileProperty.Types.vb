@@ -54,6 +54,19 @@ Partial Public Class ProfileProperty
         Unavailable = 8
         OtherThanPDF = 9
         Processing = 10
+        ' names the import dialog (009) gives these states
+        All = Import
+        ProfileDefault = Import
+        STD_OCR = Import
+        AddNewProfile = Import
+        OnlyDocSearch = NotdoOCRImport
+        _OCRNO = NotdoOCRImport
+        IgnoreExistingText = NotdoOCRImport
+        MoveProfile = NotdoOCRImport
+        Preserve = NotdoOCRImport
+        none = OtherThanPDF
+        NoOCRNoDirectText = OtherThanPDF
+        EditProfile = OtherThanPDF
     End Enum
 
     Public Enum AuditEvent
