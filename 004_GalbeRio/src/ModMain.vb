@@ -157,7 +157,7 @@ Public Module ModMain
         CAD = AutoCadDrawing
         DrawingFile = AutoCadDrawing
         DrawingPreview = AutoCadDrawing
-        lLText
+        lLText = Email
     End Enum
     Public Enum LogLocation
         Client
