@@ -1,0 +1,30 @@
+Imports DevExpress.XtraEditors
+Imports DevExpress.XtraGrid
+Imports DevExpress.XtraRichEdit
+Imports Reader = dvEmailReader.dvEmailReader
+
+Public Class dvEmailReaderTests
+    ' An .eml with one attachment, read from a path as the previewer (005) hands it on.
+    <Fact>
+    Public Sub AnEmlIsReadWithItsHeaderBodyAndAttachment()
+        Dim p As String = Path.Combine(Path.GetTempPath(), "dvEmailReader.Tests.eml")
+        File.WriteAllText(p, "From: Ann <ann@example.org>" & vbCrLf & "To: Bob <bob@example.org>" & vbCrLf & "Cc: Cy <cy@example.org>" & vbCrLf &
+            "Subject: Invoice 42" & vbCrLf & "Date: Mon, 14 Dec 2026 10:00:00 +0000" & vbCrLf & "MIME-Version: 1.0" & vbCrLf &
+            "Content-Type: multipart/mixed; boundary=""b1""" & vbCrLf & vbCrLf &
+            "--b1" & vbCrLf & "Content-Type: text/plain" & vbCrLf & vbCrLf & "The invoice is attached." & vbCrLf &
+            "--b1" & vbCrLf & "Content-Type: text/plain; name=""invoice.txt""" & vbCrLf & "Content-Disposition: attachment; filename=""invoice.txt""" & vbCrLf & vbCrLf & "42 EUR" & vbCrLf &
+            "--b1--" & vbCrLf)
+        Dim f As New Form
+        Dim c As New Reader With {.Dock = DockStyle.Fill}
+        f.Controls.Add(c)
+        f.Show()
+        c.LoadDocument("", p, True)
+        Assert.Equal("Invoice 42", Boxes.Find(Of TextEdit)(c, "txtSubject").Text)
+        Assert.Contains("bob@example.org", Boxes.Find(Of TextEdit)(c, "txtTo").Text)
+        Assert.Contains("cy@example.org", Boxes.Find(Of TextEdit)(c, "txtCc").Text)
+        Assert.Contains("The invoice is attached.", Boxes.Find(Of RichEditControl)(c, "rtfEmailViewer").Text)
+        Dim grid = Boxes.Find(Of GridControl)(c, "gdIcon")
+        Assert.Equal(1, CType(grid.DataSource, DataTable).Rows.Count)
+        f.Dispose()
+    End Sub
+End Class
