@@ -38,3 +38,13 @@ Partial Public Class frmAddFileFolder
     End Sub
 #End Region
 End Class
+
+Partial Public Class frmAddFileFolder
+    ''' <summary>Releases every OCR language button but the one of this language.</summary>
+    Private Sub removeChk_otherbtns_ocr(ByVal Language As Object)
+        For Each item As DevExpress.XtraBars.BarItem In barViewer.Items
+            Dim btn = TryCast(item, DevExpress.XtraBars.BarButtonItem)
+            If btn IsNot Nothing AndAlso btn.Name.StartsWith("tbtn") AndAlso btn.Caption <> Language.ToString Then btn.Down = False
+        Next
+    End Sub
+End Class
