@@ -193,7 +193,7 @@ Partial Public Class frmAddFileFolder
             Dim txt As Object
             ' Each call rebuilds dsFile from the schema, so rows from an earlier add-in import are
             ' dropped.
-            dsFile = ModDataset.Schema_dataset()
+            dsFile = ModDataset.Schema_dataset(objDB)
             ' Columns 0, 1 and 2 of the first table are read as profile ID, property ID and value,
             ' in that order. The Int16 index allows at most 32,767 rows.
             For i As Int16 = 0 To ruleProfile.Tables(0).Rows.Count - 1

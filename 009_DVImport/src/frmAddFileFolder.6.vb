@@ -126,7 +126,7 @@ Partial Public Class frmAddFileFolder
                         Exit Sub
                     End If
                 End If
-                dsFile = Schema_dataset()
+                dsFile = Schema_dataset(objDB)
                 FillProperty()
             End If
             ValvoTix1.ReleaseGDPImage()

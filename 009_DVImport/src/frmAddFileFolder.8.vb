@@ -96,7 +96,7 @@ Partial Public Class frmAddFileFolder
                                 Dim strFoldPropIds As String = ""
                                 Dim strPropIds As String = ""
                                 Dim strPropVals As String = ""
-                                GetFilePropIdPropval(drItem.Item("PATH").ToString, strPropIds, strFoldPropIds, strPropVals)
+                                PropProf.GetFilePropIdPropval(drItem.Item("PATH").ToString, strPropIds, strFoldPropIds, strPropVals)
                                 ' Each parameter adds one entry to each of the five lists, in the
                                 ' same order: name, value, marker, SQL type, type size. This keeps
                                 ' the lists parallel. arrCrtRetvals receives the results and gets
@@ -238,7 +238,7 @@ Partial Public Class frmAddFileFolder
                                 Dim strFoldPropIds As String = ""
                                 Dim strPropIds As String = ""
                                 Dim strPropVals As String = ""
-                                GetFilePropIdPropval(drItem.Item("PATH").ToString, strPropIds, strFoldPropIds, strPropVals)
+                                PropProf.GetFilePropIdPropval(drItem.Item("PATH").ToString, strPropIds, strFoldPropIds, strPropVals)
                                 arrFoldColNames.Add("FOLDERPATH")
                                 arrFoldColVals.Add(strRootPath & "\")
                                 arrFoldColSizes.Add(1)
@@ -411,7 +411,7 @@ Partial Public Class frmAddFileFolder
                                 Dim strFoldPropIds As String = ""
                                 Dim strPropIds As String = ""
                                 Dim strPropVals As String = ""
-                                GetFilePropIdPropval(drItem.Item("PATH").ToString, strPropIds, strFoldPropIds, strPropVals)
+                                PropProf.GetFilePropIdPropval(drItem.Item("PATH").ToString, strPropIds, strFoldPropIds, strPropVals)
 
                                 arrCrtFoldColNames.Add("FOLDERPATH")
                                 arrCrtFoldColVals.Add(strRootPath & "\")
@@ -574,7 +574,7 @@ Partial Public Class frmAddFileFolder
                                 Dim strFoldPropIds As String = ""
                                 Dim strPropIds As String = ""
                                 Dim strPropVals As String = ""
-                                GetFilePropIdPropval(drItem.Item("PATH").ToString, strPropIds, strFoldPropIds, strPropVals)
+                                PropProf.GetFilePropIdPropval(drItem.Item("PATH").ToString, strPropIds, strFoldPropIds, strPropVals)
                                 arrFoldColNames.Add("FOLDERPATH")
                                 arrFoldColVals.Add(strRootPath & "\")
                                 arrFoldColSizes.Add(1)

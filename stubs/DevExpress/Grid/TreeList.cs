@@ -97,7 +97,7 @@ namespace DevExpress.XtraTreeList
         public new object StateImageList { get => StateImageListCore; set { StateImageListCore = value; if (value is ImageList il && ImageList == null) ImageList = il; } }
         object StateImageListCore;
         public object SelectImageList { get => ImageList; set => ImageList = value as ImageList; }
-        internal string KeyFieldName { get; set; } = "ID";
+        public string KeyFieldName { get; set; } = "ID";
         public string ParentFieldName { get; set; } = "ParentID";
         public string DataMember { get; set; } = "";
         public int TreeLevelWidth { get; set; } = 18;
@@ -108,6 +108,7 @@ namespace DevExpress.XtraTreeList
         public int RowHeight { get; set; } = -1;
         public TreeListColumn FocusedColumn { get; set; }
         public object DataSource { get => dataSource; set { dataSource = value; LoadData(); } }
+        public void RefreshDataSource() { LoadData(); }
         public void BeginInit() => lockCount++;
         public void EndInit() { if (--lockCount <= 0) lockCount = 0; FocusFirst(); }
         public new void BeginUpdate() { lockCount++; base.BeginUpdate(); }

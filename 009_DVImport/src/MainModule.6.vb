@@ -1,0 +1,77 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Runtime.InteropServices
+Imports DBOperation
+Imports DevExpress.XtraRichEdit
+Imports GalbeRio.ModMain
+Imports Microsoft.Win32
+
+Partial Public Module MainModule
+
+    <DllImport("kernel32.dll", CharSet:=CharSet.Auto, SetLastError:=True)>
+    Private Function SetProcessWorkingSetSize(ByVal procHandle As IntPtr, ByVal min As Integer, ByVal max As Integer) As Boolean
+    End Function
+
+    ''' <summary>
+    ''' The session start that the add-ins, the scanning station and the viewers run before they hand work to clsIPC: the
+    ''' client's settings (HKCU Software\Melranex\DVSB: SYSLG the user, SQLINSTANCENAME, DBNAME, DBPWD) give the
+    ''' connection as the add-ins' CreateConnection builds it; then the user's rights and defaults, the messages, the
+    ''' file kinds and the stamp settings.
+    ''' </summary>
+    Public Sub Main(ByVal args() As String)
+        Try
+            Cl_En = New CultureInfo("en-US")
+            ScaleFactor = 1
+            LocRM = New Resources.ResourceManager("DVImport.messages", GetType(MainModule).Assembly)
+            Dim strInstance, strDBName, strPwd As String
+            Using key As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False)
+                strUserId = key.GetValue("SYSLG")
+                strInstance = key.GetValue("SQLINSTANCENAME")
+                strDBName = key.GetValue("DBNAME")
+                strPwd = DecryptString(key.GetValue("DBPWD", ""), "", False)
+            End Using
+            JalraVex.mainmodule.ConnectionString = GetSQLConnectionStringBuilder(strInstance, "DVSBSA", strPwd, strDBName, "True", "True")
+            objDB = New clsSQLDBOperation(JalraVex.mainmodule.ConnectionString)
+            blnIsAdmin = CBool(objDB.storeProcedureScalar("DBO.ISADMINUSER", New ArrayList From {"UID"}, New ArrayList From {strUserId}))
+            objUserDefaults = New JalraVex.MelranexUserSettings.UserSettings(strUserId, JalraVex.MelranexUserSettings.UserSettings.UseAt.Client)
+            ArrListExtension = New ArrayList
+            FillOfficeExtention()
+            FillGDPictureSupoortedExtensions()
+            FillAutoStampData()
+        Catch ex As Exception
+            WriteLogError(LogLocation.Client, ex)
+        End Try
+    End Sub
+
+    ''' <summary>The client's icon on a form.</summary>
+    Public Sub LoadApplicationIcon(ByVal frm As Form)
+        Try
+            Dim ico As Stream = GetType(MainModule).Assembly.GetManifestResourceStream("DVImport.AppIconClient.ico")
+            If ico IsNot Nothing Then frm.Icon = New Icon(ico)
+            OptimizeMemory()
+        Catch ex As Exception
+            WriteLog(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>The folder that checked-out documents go to: the user's FILEPATH setting, with a closing separator.</summary>
+    Public Function SetChekoutPath(ByVal strPath As Object) As String
+        Dim strFolder As String = If(strPath Is Nothing OrElse strPath.ToString = "", Path.Combine(Path.GetTempPath(), "Melranex"), strPath.ToString)
+        If Not strFolder.EndsWith("\") AndAlso Not strFolder.EndsWith(Path.DirectorySeparatorChar) Then strFolder &= "\"
+        Directory.CreateDirectory(strFolder)
+        Return strFolder
+    End Function
+
+    ''' <summary>Which footers the document's first section has.</summary>
+    Public Function HasFooter_DocFile(ByVal server As RichEditDocumentServer) As FooterType
+        Dim sec As API.Native.Section = server.Document.Sections(0)
+        Dim blnPrimary As Boolean = sec.HasFooter(API.Native.HeaderFooterType.Primary)
+        Dim blnFirst As Boolean = sec.HasFooter(API.Native.HeaderFooterType.First)
+        Dim blnEven As Boolean = sec.HasFooter(API.Native.HeaderFooterType.Even)
+        If blnFirst AndAlso blnEven Then Return FooterType.DiffFirstPageDiffOddEven
+        If blnFirst Then Return FooterType.DiffFirstPage
+        If blnEven Then Return FooterType.DiffOddEven
+        If blnPrimary Then Return FooterType.PrimaryFooter
+        Return FooterType.NoFooter
+    End Function
+End Module
