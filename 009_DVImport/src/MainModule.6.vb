@@ -19,10 +19,10 @@ Partial Public Module MainModule
     ''' file kinds and the stamp settings.
     ''' </summary>
     Public Sub Main(ByVal args() As String)
+        Cl_En = New CultureInfo("en-US")
+        ScaleFactor = 1
+        LocRM = New Resources.ResourceManager("DVImport.messages", GetType(MainModule).Assembly)
         Try
-            Cl_En = New CultureInfo("en-US")
-            ScaleFactor = 1
-            LocRM = New Resources.ResourceManager("DVImport.messages", GetType(MainModule).Assembly)
             Dim strInstance, strDBName, strPwd As String
             Using key As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False)
                 strUserId = key.GetValue("SYSLG")
@@ -30,8 +30,14 @@ Partial Public Module MainModule
                 strDBName = key.GetValue("DBNAME")
                 strPwd = DecryptString(key.GetValue("DBPWD", ""), "", False)
             End Using
-            JalraVex.mainmodule.ConnectionString = GetSQLConnectionStringBuilder(strInstance, "DVSBSA", strPwd, strDBName, "True", "True")
-            objDB = New clsSQLDBOperation(JalraVex.mainmodule.ConnectionString)
+            Dim strConn As String = GetSQLConnectionStringBuilder(strInstance, "DVSBSA", strPwd, strDBName, "True", "True")
+            objDB = New clsSQLDBOperation(strConn)
+            JalraVex.mainmodule.ConnectionString = strConn
+        Catch ex As Exception
+            ' no connection of its own: the session goes on with the one its host handed it, if any
+            WriteLogError(LogLocation.Client, ex)
+        End Try
+        Try
             blnIsAdmin = CBool(objDB.storeProcedureScalar("DBO.ISADMINUSER", New ArrayList From {"UID"}, New ArrayList From {strUserId}))
             objUserDefaults = New JalraVex.MelranexUserSettings.UserSettings(strUserId, JalraVex.MelranexUserSettings.UserSettings.UseAt.Client)
             ArrListExtension = New ArrayList
