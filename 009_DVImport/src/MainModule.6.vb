@@ -30,11 +30,14 @@ Partial Public Module MainModule
                 strDBName = key.GetValue("DBNAME")
                 strPwd = DecryptString(key.GetValue("DBPWD", ""), "", False)
             End Using
+            ' Without a password (the stored one decrypts to none) there is no connection of its own: the session goes
+            ' on with the one its host handed it, if any.
             Dim strConn As String = GetSQLConnectionStringBuilder(strInstance, "DVSBSA", strPwd, strDBName, "True", "True")
-            objDB = New clsSQLDBOperation(strConn)
-            JalraVex.mainmodule.ConnectionString = strConn
+            If strConn IsNot Nothing Then
+                objDB = New clsSQLDBOperation(strConn)
+                JalraVex.mainmodule.ConnectionString = strConn
+            End If
         Catch ex As Exception
-            ' no connection of its own: the session goes on with the one its host handed it, if any
             WriteLogError(LogLocation.Client, ex)
         End Try
         Try

@@ -137,9 +137,9 @@ Partial Public Class frmAddFileFolder
             ' DEV2012 - DV-4208 --Document drive name is not correct when system name has space.
             For Each ro As DataRow In dsTree.Tables("SOURCE").Rows
 
-                ' Source rows are matched to profile rows by AUDITPATH. A non-empty profile title
+                ' Source rows are matched to profile rows by DOCID (the source path). A non-empty profile title
                 ' replaces NAME, and an empty one keeps the source name.
-                Dim rotempFltr = (From n In PropProf.dsFl_Prof.Tables("FILEDETAILS") Where n.Item("AUDITPATH") = ro("PATH"))
+                Dim rotempFltr = (From n In PropProf.dsFl_Prof.Tables("FILEDETAILS") Where n.Item("DOCID") = ro("PATH"))
                 Dim rotemp = (From N In rotempFltr Select N)
                 If rotemp.Count > 0 Then
                     Dim _file_title As String = rotemp(0)("NAME")

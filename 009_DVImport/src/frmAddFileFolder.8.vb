@@ -54,7 +54,7 @@ Partial Public Class frmAddFileFolder
                         ' PATH. The query is deferred. Every Count and (0) below runs it again
                         ' against the current FILEDETAILS rows, so edits made further down are
                         ' seen by later reads of drFIleDets.
-                        Dim drFIleDets = (From n In PropProf.dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where n.Item("SOURCEPATHFF") = drItem.Item("PATH") Select n)
+                        Dim drFIleDets = (From n In PropProf.dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where n.Item("DOCID") = drItem.Item("PATH") Select n)
                         If drFIleDets.Count > 0 Then
                             drCont.Item("NOTES") = drFIleDets(0)("DOCNOTES")
                             drCont.Item("FILEDESC") = drFIleDets(0)("DESC")
@@ -172,7 +172,7 @@ Partial Public Class frmAddFileFolder
                                 ' later SOURCE row with the same PATH from calling
                                 ' CREATEFOLDERPATH again. That row reaches the BLNDYNPATH branch
                                 ' instead and, if the flag is set, reuses this path.
-                                Dim drCopyFFs = (From n In PropProf.dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where n.Item("PATH") = drItem.Item("PATH") Select n)
+                                Dim drCopyFFs = (From n In PropProf.dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where n.Item("DOCID") = drItem.Item("PATH") Select n)
                                 If drCopyFFs.Count > 0 Then
                                     For Each dr2Upd As DataRow In drCopyFFs
                                         dr2Upd("DYNPATH") = ""
@@ -291,7 +291,7 @@ Partial Public Class frmAddFileFolder
                                 objDB.storeProcedureNonQuery("CREATEFOLDERPATH", arrFoldColNames, arrFoldColVals, arrFoldColSizes, arrFoldRetvals, arrFoldColTypes, arrFoldCoTypeSizes)
                                 Dim strFoldParentFPIDPath As String = arrFoldRetvals(0).ToString
                                 drStr.Item("DESTINATIONFOLDERPATH") = strFoldParentFPIDPath
-                                Dim drCopyFFs = (From n In PropProf.dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where n.Item("PATH") = drItem.Item("PATH") Select n)
+                                Dim drCopyFFs = (From n In PropProf.dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where n.Item("DOCID") = drItem.Item("PATH") Select n)
                                 If drCopyFFs.Count > 0 Then
                                     For Each dr2Upd As DataRow In drCopyFFs
                                         dr2Upd("DYNPATH") = ""
@@ -372,7 +372,7 @@ Partial Public Class frmAddFileFolder
                         drCont.Item("SFILEPATH") = drItem("PATH").ToString
                         drCont.Item("DESTINATIONFILEPATH") = strFullParentIDPath.ToString
                         drCont.Item("FILEFOLDER") = drItem("FILEFOLDER").ToString
-                        Dim drFIleDet = (From N In PropProf.dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where N.Item("PATH") = drItem.Item("PATH") Select N)
+                        Dim drFIleDet = (From N In PropProf.dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where N.Item("DOCID") = drItem.Item("PATH") Select N)
                         If drFIleDet.Count > 0 Then
                             drCont.Item("NOTES") = drFIleDet(0)("DOCNOTES")
                             drCont.Item("FILEDESC") = drFIleDet(0)("DESC")
@@ -465,7 +465,7 @@ Partial Public Class frmAddFileFolder
                                 ' The created id path replaces both the default destination and
                                 ' any FOLDERPATH-based one for this row.
                                 drCont.Item("DESTINATIONFILEPATH") = strParentFPIDPath
-                                Dim drCopyFFs = (From n In PropProf.dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where n.Item("PATH") = drItem.Item("PATH") Select n)
+                                Dim drCopyFFs = (From n In PropProf.dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where n.Item("DOCID") = drItem.Item("PATH") Select n)
                                 If drCopyFFs.Count > 0 Then
                                     For Each dr2Upd As DataRow In drCopyFFs
                                         dr2Upd("DYNPATH") = ""
@@ -540,7 +540,7 @@ Partial Public Class frmAddFileFolder
                         drStr.Item("DESTINATIONFOLDERPATH") = strFullParentIDPath.ToString
                         drStr.Item("FILEFOLDER") = drItem("FILEFOLDER").ToString
                         ' Plain folders match their details on PATH, like DF and FF files.
-                        Dim drFIleDetf = (From N In PropProf.dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where N.Item("PATH") = drItem.Item("PATH") Select N)
+                        Dim drFIleDetf = (From N In PropProf.dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where N.Item("DOCID") = drItem.Item("PATH") Select N)
                         If drFIleDetf.Count > 0 Then
                             drStr.Item("FOLDERDESC") = drFIleDetf(0)("DESC")
                             drStr.Item("SECTIONID") = drFIleDetf(0)("SECTION")
@@ -627,7 +627,7 @@ Partial Public Class frmAddFileFolder
                                 ' then ends the loop before this folder row is added.
                                 Dim strFoldParentFPIDPath As String = arrFoldRetvals(0).ToString
                                 drStr.Item("DESTINATIONFOLDERPATH") = strFoldParentFPIDPath
-                                Dim drCopyFFs = (From n In PropProf.dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where n.Item("PATH") = drItem.Item("PATH") Select n)
+                                Dim drCopyFFs = (From n In PropProf.dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where n.Item("DOCID") = drItem.Item("PATH") Select n)
                                 If drCopyFFs.Count > 0 Then
                                     For Each dr2Upd As DataRow In drCopyFFs
                                         dr2Upd("DYNPATH") = ""

@@ -58,6 +58,10 @@ Public Module ModDataset
             Dim colFileFolder As DataColumn
             colFileFolder = New DataColumn("FILEFOLDER")
             dsHold.Tables("CONTAINER").Columns.Add(colFileFolder)
+            ' the flag, workflow and content hash the import dialog (009) gives each file and folder
+            dsHold.Tables("CONTAINER").Columns.Add(New DataColumn("FLAGID"))
+            dsHold.Tables("CONTAINER").Columns.Add(New DataColumn("WFID"))
+            dsHold.Tables("CONTAINER").Columns.Add(New DataColumn("HASHCODE"))
 
             strQuery = "SELECT TOP 1 * FROM FOLDERSTRUCTURE"
             objDB.cmdSchema(strQuery, dsHold, "FOLDERSTRUCTURE")
@@ -84,6 +88,7 @@ Public Module ModDataset
 
             colFileFolder = New DataColumn("FILEFOLDER")
             dsHold.Tables("FOLDERSTRUCTURE").Columns.Add(colFileFolder)
+            dsHold.Tables("FOLDERSTRUCTURE").Columns.Add(New DataColumn("WFID"))
             dsHold.Tables("FOLDERSTRUCTURE").Columns("OWNERID").AllowDBNull = True
             dsHold.Tables("FOLDERSTRUCTURE").Columns("CHECKOUTFLG").AllowDBNull = True
             dsHold.Tables("FOLDERSTRUCTURE").Columns("SELFDELETEFLAG").AllowDBNull = True

@@ -1,0 +1,155 @@
+Imports System.Reflection
+Imports DevExpress.XtraEditors
+Imports DevExpress.XtraTreeList
+Imports DVImport
+
+<Collection("db")>
+Public Class DVImportTests
+    Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "DVImport.Tests", Guid.NewGuid.ToString("N"))
+
+    Public Sub New(fx As SqlServerFixture)
+        Directory.CreateDirectory(dir)
+        Start()
+    End Sub
+
+    ' The session start as a caller runs it. The client's stored password is decrypted through the placeholder key,
+    ' which gives none and so no connection of its own: the test hands the session the connection the registry names.
+    Private Shared Sub Start()
+        MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
+        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
+        GetType(OpenVault.frmOpenvault).Assembly.GetType("OpenVault.modOpenvault").GetField("objDB").SetValue(Nothing, MainModule.objDB)
+        MainModule.Main(New String(0) {})
+    End Sub
+
+    Private Function NewFile(ByVal name As String, ByVal text As String) As String
+        Dim p As String = Path.Combine(dir, name)
+        Directory.CreateDirectory(Path.GetDirectoryName(p))
+        File.WriteAllText(p, text)
+        Return p
+    End Function
+
+    Private Shared Sub Invoke(ByVal f As Form, ByVal name As String, ParamArray args As Object())
+        GetType(frmAddFileFolder).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).Invoke(f, args)
+    End Sub
+
+    ' In the shown import dialog: the destination picked in the repository dialog, then Import.
+    Private Shared Sub ImportInto(ByVal f As frmAddFileFolder, ByVal idPath As String, ByVal namePath As String)
+        Using b As New Boxes
+            b.On(Of OpenVault.frmOpenvault)(Sub(ov)
+                                                ov.arrIDPath.Add(idPath)
+                                                ov.arrNamePath.Add(namePath)
+                                                ov.DialogResult = DialogResult.OK
+                                            End Sub)
+            Invoke(f, "cmdPath_ButtonClick", f.cmdPath, Nothing)
+        End Using
+        ' the profile picked in the profile picker
+        f.PropProf.ProfileId = "PR0001"
+        f.cmdImport.PerformClick()
+    End Sub
+
+    Private Shared Function Files(ByVal folderId As String) As String()
+        Dim names As New List(Of String)
+        Using c As New SqlClient.SqlConnection(SqlServerFixture.ConnectionString), cmd As New SqlClient.SqlCommand("SELECT FILENAME FROM CONTAINER WHERE FOLDERID=@p0 ORDER BY FILENAME", c)
+            c.Open()
+            cmd.Parameters.AddWithValue("@p0", folderId)
+            Using r = cmd.ExecuteReader()
+                While r.Read() : names.Add(r.GetString(0)) : End While
+            End Using
+        End Using
+        Return names.ToArray
+    End Function
+
+    <Fact>
+    Public Sub TheSessionStartTakesTheUserAndHisRightsFromTheClientSettings()
+        Assert.Equal("UR0001", MainModule.strUserId)
+        Assert.True(MainModule.blnIsAdmin)
+        Assert.NotNull(MainModule.objUserDefaults)
+        Assert.Contains(".docx", MainModule.ArrListExtension.Cast(Of String))
+        Assert.Equal(Boxes.Msg("A49"), MainModule.Message("A49"))
+    End Sub
+
+    ' SENDTODVSB as the viewers send it: the dialog lists the two files, previews one and files both.
+    <Fact>
+    Public Sub SendToDvsbOpensTheImportDialogWithTheFilesAndFilesThem()
+        Dim a As String = NewFile("minutes.txt", "board minutes"), b As String = NewFile("plan.txt", "site plan")
+        Dim listed As String() = Nothing, previewed As String = Nothing
+        Using bx As New Boxes
+            bx.On(Of frmAddFileFolder)(Sub(f)
+                                           listed = f.dsTree.Tables("SOURCE").Rows.Cast(Of DataRow).Select(Function(r) r("NAME").ToString).OrderBy(Function(n) n).ToArray
+                                           f.trvAdd.FocusedNode = f.trvAdd.FindNodeByFieldValue("PATH", a)
+                                           Boxes.Find(Of SimpleButton)(f, "btnPreview").PerformClick()
+                                           previewed = Boxes.Find(Of DevExpress.XtraRichEdit.RichEditControl)(f, "rtfViewer").Text
+                                           ImportInto(f, "CB00000001\FD00000001", "Repository\Main\Invoices")
+                                       End Sub)
+            Dim ipc As New clsIPC
+            ipc.MessageParse("SENDTODVSB?" & a & "?" & b)
+        End Using
+        Assert.Equal({"minutes.txt", "plan.txt"}, listed)
+        Assert.Contains("board minutes", previewed)
+        Assert.Equal({"minutes.txt", "plan.txt"}, Files("FD00000001"))
+        Assert.Equal(Text.Encoding.UTF8.GetBytes("site plan"), CType(SqlServerFixture.Scalar("SELECT DOCUMENT FROM CONTAINER WHERE FILENAME='plan.txt'"), Byte()))
+        SqlServerFixture.Scalar("DELETE FROM CONTAINER")
+    End Sub
+
+    ' A folder tree: its folders are made under the destination and each file goes into its own folder.
+    <Fact>
+    Public Sub AFolderTreeIsFiledWithItsFolders()
+        NewFile(Path.Combine("Projects", "brief.txt"), "brief")
+        NewFile(Path.Combine("Projects", "Drawings", "front.txt"), "front")
+        Using bx As New Boxes
+            bx.On(Of frmAddFileFolder)(Sub(f) ImportInto(f, "CB00000001\FD00000001", "Repository\Main\Invoices"))
+            Call New clsIPC().MessageParse("SENDTODVSB?" & Path.Combine(dir, "Projects"))
+        End Using
+        Dim projects As String = CStr(SqlServerFixture.Scalar("SELECT FOLDERID FROM FOLDERSTRUCTURE WHERE FOLDERNAME='Projects' AND FOLDERHEADER='FD00000001'"))
+        Dim drawings As String = CStr(SqlServerFixture.Scalar("SELECT FOLDERID FROM FOLDERSTRUCTURE WHERE FOLDERNAME='Drawings' AND FOLDERHEADER=@p0", projects))
+        Assert.Equal({"brief.txt"}, Files(projects))
+        Assert.Equal({"front.txt"}, Files(drawings))
+        SqlServerFixture.Scalar("DELETE FROM CONTAINER")
+    End Sub
+
+    ' A name the folder already holds gets a number; a user without the right to add files is refused.
+    <Fact>
+    Public Sub ADuplicateNameIsNumberedAndAUserWithoutRightsIsRefused()
+        Dim a As String = NewFile("report.txt", "v1")
+        For i As Integer = 1 To 2
+            Using bx As New Boxes
+                bx.On(Of frmAddFileFolder)(Sub(f) ImportInto(f, "CB00000001\FD00000001", "Repository\Main\Invoices"))
+                Call New clsIPC().MessageParse("SENDTODVSB?" & a)
+            End Using
+        Next
+        Assert.Equal({"report (1).txt", "report.txt"}, Files("FD00000001"))
+        SqlServerFixture.Scalar("DELETE FROM CONTAINER")
+        MainModule.strUserId = "UR0002"
+        MainModule.blnIsAdmin = False
+        Dim texts As List(Of String) = Nothing
+        Try
+            Using bx As New Boxes
+                bx.On(Of frmAddFileFolder)(Sub(f) ImportInto(f, "CB00000001\FD00000001", "Repository\Main\Invoices"))
+                Call New clsIPC().MessageParse("SENDTODVSB?" & a)
+                texts = bx.Texts
+            End Using
+        Finally
+            Start()
+        End Try
+        Assert.Contains(Boxes.Msg("A49"), texts)
+        Assert.Empty(Files("FD00000001"))
+    End Sub
+
+    ' A title with a character that no file name may hold is refused.
+    <Fact>
+    Public Sub AnInvalidFileNameIsRefused()
+        Dim a As String = NewFile("memo.txt", "memo")
+        Dim texts As List(Of String) = Nothing
+        Using bx As New Boxes
+            bx.On(Of frmAddFileFolder)(Sub(f)
+                                           Dim txt = Boxes.Find(Of TextEdit)(f, "txtfilename")
+                                           txt.Text = "me:mo"
+                                           Invoke(f, "txtFilename_Validating", txt, New ComponentModel.CancelEventArgs)
+                                           f.cmdCancel.PerformClick()
+                                       End Sub)
+            Call New clsIPC().MessageParse("SENDTODVSB?" & a)
+            texts = bx.Texts
+        End Using
+        Assert.Contains(texts, Function(t) t.StartsWith(Boxes.Msg("A62")))
+    End Sub
+End Class
