@@ -64,7 +64,7 @@ Partial Public Class frmAddFileFolder
                 For Each drChild As DataRow In dt.Rows
                     If drChild("PATH").ToString.StartsWith(strPath & IO.Path.DirectorySeparatorChar) Then
                         If drChild("PARENT") Is DBNull.Value AndAlso drChild("FILEFOLDER") <> "DF" Then drChild("PARENT") = strPath
-                        If drChild("FILEFOLDER") <> "DF" Then drChild("DIR") = dr("DIR") & drChild("DIR").ToString.Substring(drChild("DIR").ToString.IndexOf("\"c, 1) + If(drChild("DIR").ToString.IndexOf("\"c, 1) < 0, drChild("DIR").ToString.Length + 1, 0))
+                        If drChild("FILEFOLDER") <> "DF" Then drChild("DIR") = dr("DIR") & drChild("DIR")
                         drChild("DIRID") = drChild("DIR")
                     End If
                 Next
