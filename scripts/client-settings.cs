@@ -1,0 +1,12 @@
+// The client's settings (HKCU Software\Melranex\DVSB) as the client's setup and login leave them for the user who
+// signed in: the administrator UR0001 on the database scripts/sqlserver.sh made. Run by csharp after that script:
+//   SQLSTANDIN_PORT=14333 csharp scripts/client-settings.cs
+var env = System.Environment.GetEnvironmentVariables();
+string port = (string)env["SQLSTANDIN_PORT"] ?? "14333", db = (string)env["DVSB_DB"] ?? "DVSB";
+var key = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@"Software\Melranex\DVSB");
+key.SetValue("SYSLG", "UR0001");
+key.SetValue("SQLINSTANCENAME", "127.0.0.1," + port);
+key.SetValue("DBNAME", db);
+key.SetValue("LNCULTURE", "en-US");
+key.Close();
+System.Console.WriteLine("client settings set: SYSLG=UR0001 SQLINSTANCENAME=127.0.0.1," + port + " DBNAME=" + db);
