@@ -152,4 +152,22 @@ Public Class DVImportTests
         End Using
         Assert.Contains(texts, Function(t) t.StartsWith(Boxes.Msg("A62")))
     End Sub
+    ' ADSV as the Office add-ins send it: the document is filed and its id goes back; saved locally, the reply says so.
+    <Fact>
+    Public Sub AdsvFilesTheAddinsDocumentAndRepliesWithItsId()
+        Dim a As String = NewFile("budget.xlsx", "cells")
+        Dim ipc As New clsIPC With {.EnableLocalSave = True}
+        Using bx As New Boxes
+            bx.On(Of frmAddFileFolder)(Sub(f) ImportInto(f, "CB00000001\FD00000001", "Repository\Main\Invoices"))
+            ipc.MessageParse("ADSV?" & a & "?16.0?SV?MELRANEX_TO_EXCEL")
+        End Using
+        Dim id As String = CStr(SqlServerFixture.Scalar("SELECT FILEID FROM CONTAINER WHERE FILENAME='budget.xlsx'"))
+        Assert.Equal("DVSV|" & a & "||" & id & "|1", ipc.ReturnMessageIPC)
+        Using bx As New Boxes
+            bx.On(Of frmAddFileFolder)(Sub(f) Boxes.Find(Of SimpleButton)(f, "btnsavelocal").PerformClick())
+            ipc.MessageParse("ADSV?" & a & "?16.0?SV?MELRANEX_TO_EXCEL")
+        End Using
+        Assert.Equal("DVSV||||2", ipc.ReturnMessageIPC)
+        SqlServerFixture.Scalar("DELETE FROM CONTAINER")
+    End Sub
 End Class
