@@ -16,7 +16,7 @@ Partial Public Module MainModule
     ''' The session start that the add-ins, the scanning station and the viewers run before they hand work to clsIPC: the
     ''' client's settings (HKCU Software\Melranex\DVSB: SYSLG the user, SQLINSTANCENAME, DBNAME, DBPWD) give the
     ''' connection as the add-ins' CreateConnection builds it; then the user's rights and defaults, the messages, the
-    ''' file kinds and the stamp settings.
+    ''' file kinds, the stamp settings and the download folder.
     ''' </summary>
     Public Sub Main(ByVal args() As String)
         Cl_En = New CultureInfo("en-US")
@@ -43,6 +43,7 @@ Partial Public Module MainModule
         Try
             blnIsAdmin = CBool(objDB.storeProcedureScalar("DBO.ISADMINUSER", New ArrayList From {"UID"}, New ArrayList From {strUserId}))
             objUserDefaults = New JalraVex.MelranexUserSettings.UserSettings(strUserId, JalraVex.MelranexUserSettings.UserSettings.UseAt.Client)
+            strDownloadPath = Path.Combine(CStr(objUserDefaults.GetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.TemporaryLocation, Path.GetTempPath())), "Melranex")
             ArrListExtension = New ArrayList
             FillOfficeExtention()
             FillGDPictureSupoortedExtensions()

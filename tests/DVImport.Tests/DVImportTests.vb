@@ -170,4 +170,28 @@ Public Class DVImportTests
         Assert.Equal("DVSV||||2", ipc.ReturnMessageIPC)
         SqlServerFixture.Scalar("DELETE FROM CONTAINER")
     End Sub
+    ' ADVF: the document picked in the repository dialog is downloaded for reading and its path and id go back.
+    <Fact>
+    Public Sub AdvfDownloadsThePickedDocumentAndRepliesWithItsPath()
+        Dim a As String = NewFile("terms.txt", "terms of sale")
+        Using bx As New Boxes
+            bx.On(Of frmAddFileFolder)(Sub(f) ImportInto(f, "CB00000001\FD00000001", "Repository\Main\Invoices"))
+            Call New clsIPC().MessageParse("SENDTODVSB?" & a)
+        End Using
+        Dim id As String = CStr(SqlServerFixture.Scalar("SELECT FILEID FROM CONTAINER WHERE FILENAME='terms.txt'"))
+        Dim ipc As New clsIPC
+        Using bx As New Boxes
+            bx.On(Of OpenVault.frmOpenvault)(Sub(ov)
+                                                 ov.arrIDPath.Add("CB00000001\FD00000001\" & id)
+                                                 ov.arrNamePath.Add("Repository\Main\Invoices\terms.txt")
+                                                 ov.DialogResult = DialogResult.OK
+                                             End Sub)
+            ipc.MessageParse("ADVF?View File Path?16.0?MELRANEX_TO_EXCEL")
+        End Using
+        Dim reply() As String = ipc.ReturnMessageIPC.Split("|"c)
+        Assert.Equal({"DVVF", "1"}, reply.Take(2).ToArray)
+        Assert.Equal(id, reply(3))
+        Assert.Equal("terms of sale", File.ReadAllText(reply(2)))
+        SqlServerFixture.Scalar("DELETE FROM CONTAINER")
+    End Sub
 End Class
