@@ -194,4 +194,47 @@ Public Class DVImportTests
         Assert.Equal("terms of sale", File.ReadAllText(reply(2)))
         SqlServerFixture.Scalar("DELETE FROM CONTAINER")
     End Sub
+    ' ADCO checks the picked document out and downloads it; ADCI files the edited copy as its new version; ADUC
+    ' releases a check-out; a document another user has checked out is refused.
+    <Fact>
+    Public Sub CheckOutCheckInAndUndoCheckOutThroughIpc()
+        Dim a As String = NewFile("contract.txt", "draft 1")
+        Using bx As New Boxes
+            bx.On(Of frmAddFileFolder)(Sub(f) ImportInto(f, "CB00000001\FD00000001", "Repository\Main\Invoices"))
+            Call New clsIPC().MessageParse("SENDTODVSB?" & a)
+        End Using
+        Dim id As String = CStr(SqlServerFixture.Scalar("SELECT FILEID FROM CONTAINER WHERE FILENAME='contract.txt'"))
+        Dim ipc As New clsIPC
+        Dim CheckOut = Sub()
+                           Using bx As New Boxes
+                               bx.On(Of OpenVault.frmOpenvault)(Sub(ov)
+                                                                    ov.arrIDPath.Add("CB00000001\FD00000001\" & id)
+                                                                    ov.arrNamePath.Add("Repository\Main\Invoices\contract.txt")
+                                                                    ov.DialogResult = DialogResult.OK
+                                                                End Sub)
+                               ipc.MessageParse("ADCO?Check out File Path?16.0?" & a & "?" & a & "?MELRANEX_TO_WORD")
+                           End Using
+                       End Sub
+        CheckOut()
+        Dim reply() As String = ipc.ReturnMessageIPC.Split("|"c)
+        Assert.Equal({"DVCO", "1"}, reply.Take(2).ToArray)
+        Assert.Equal(id, reply(3))
+        Assert.Equal("draft 1", File.ReadAllText(reply(2)))
+        Assert.Equal("UR0001", CStr(SqlServerFixture.Scalar("SELECT CHECKOUTBY FROM CONTAINER WHERE FILEID=@p0", id)))
+        File.WriteAllText(reply(2), "draft 2")
+        ipc.MessageParse("ADCI?" & reply(2) & "?" & a & "?SV?MELRANEX_TO_WORD")
+        Assert.Equal("DVCI|1|" & reply(2) & "|SV", ipc.ReturnMessageIPC)
+        Assert.Equal(Text.Encoding.UTF8.GetBytes("draft 2"), CType(SqlServerFixture.Scalar("SELECT DOCUMENT FROM CONTAINER WHERE FILEID=@p0", id), Byte()))
+        Assert.Equal(2, CInt(SqlServerFixture.Scalar("SELECT VERSIONS FROM CONTAINER WHERE FILEID=@p0", id)))
+        Assert.Equal(Text.Encoding.UTF8.GetBytes("draft 1"), CType(SqlServerFixture.Scalar("SELECT DOCUMENT FROM FILEVERSION WHERE FILEID=@p0", id & "00001"), Byte()))
+        Assert.False(CBool(SqlServerFixture.Scalar("SELECT CHECKOUTFLG FROM CONTAINER WHERE FILEID=@p0", id)))
+        CheckOut()
+        ipc.MessageParse("ADUC?" & ipc.ReturnMessageIPC.Split("|"c)(2) & "?" & a & "?MELRANEX_TO_WORD")
+        Assert.StartsWith("DVUC|1|", ipc.ReturnMessageIPC)
+        Assert.False(CBool(SqlServerFixture.Scalar("SELECT CHECKOUTFLG FROM CONTAINER WHERE FILEID=@p0", id)))
+        SqlServerFixture.Scalar("UPDATE CONTAINER SET CHECKOUTFLG=1, CHECKOUTBY='UR0002' WHERE FILEID=@p0", id)
+        CheckOut()
+        Assert.StartsWith("DVCO|0|", ipc.ReturnMessageIPC)
+        SqlServerFixture.Scalar("DELETE FROM CONTAINER")
+    End Sub
 End Class

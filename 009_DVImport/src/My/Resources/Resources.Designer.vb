@@ -104,5 +104,11 @@ Namespace My.Resources
             End Get
         End Property
 
+        Friend ReadOnly Property CheckedOutByOther() As String
+            Get
+                Return ResourceManager.GetString("CheckedOutByOther", resourceCulture)
+            End Get
+        End Property
+
     End Module
 End Namespace
