@@ -237,4 +237,28 @@ Public Class DVImportTests
         Assert.StartsWith("DVCO|0|", ipc.ReturnMessageIPC)
         SqlServerFixture.Scalar("DELETE FROM CONTAINER")
     End Sub
+    ' The previewer's "Save a copy to Melranex" (005) runs this session start and SENDTODVSB: the copy is filed again.
+    <Fact>
+    Public Sub ThePreviewersSaveCopyToMelranexFilesACopy()
+        Dim a As String = NewFile("offer.txt", "offer text")
+        Using bx As New Boxes
+            bx.On(Of frmAddFileFolder)(Sub(f) ImportInto(f, "CB00000001\FD00000001", "Repository\Main\Invoices"))
+            Call New clsIPC().MessageParse("SENDTODVSB?" & a)
+        End Using
+        Dim id As String = CStr(SqlServerFixture.Scalar("SELECT FILEID FROM CONTAINER WHERE FILENAME='offer.txt'"))
+        Dim host As New Form
+        Dim viewer As New valvoTix.valvoTix
+        host.Controls.Add(viewer)
+        host.Show()
+        viewer.ConnectionString = SqlServerFixture.ConnectionString
+        viewer.PreviewDocument(id, "offer.txt", "", "UR0001")
+        Using bx As New Boxes
+            bx.On(Of frmAddFileFolder)(Sub(f) ImportInto(f, "CB00000001\FD00000001", "Repository\Main\Invoices"))
+            GetType(valvoTix.valvoTix).GetMethod("btnSaveToMelranex_ItemClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(viewer, {Nothing, Nothing})
+        End Using
+        host.Dispose()
+        Start()
+        Assert.Equal({"offer (1).txt", "offer.txt"}, Files("FD00000001"))
+        SqlServerFixture.Scalar("DELETE FROM CONTAINER")
+    End Sub
 End Class
