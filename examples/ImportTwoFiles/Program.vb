@@ -45,7 +45,12 @@ Module Program
         ipc.MessageParse("SENDTODVSB?" & Path.GetFullPath(args(0)) & "?" & Path.GetFullPath(args(1)))
 
         Console.WriteLine("In the database, folder Imports (" & strFolderID & "):")
-        For Each dr As DataRow In MainModule.objDB.cmdDataTable("SELECT FILEID, FILENAME, FILESIZE FROM CONTAINER WHERE FOLDERID='" & strFolderID & "' ORDER BY FILEID").Rows
+        Dim dtFiles As New DataTable
+        Using da As New SqlClient.SqlDataAdapter("SELECT FILEID, FILENAME, FILESIZE FROM CONTAINER WHERE FOLDERID = @FOLDERID ORDER BY FILEID", JalraVex.mainmodule.ConnectionString)
+            da.SelectCommand.Parameters.AddWithValue("@FOLDERID", strFolderID)
+            da.Fill(dtFiles)
+        End Using
+        For Each dr As DataRow In dtFiles.Rows
             Console.WriteLine("  " & dr("FILEID").ToString & "  " & dr("FILENAME").ToString & "  " & dr("FILESIZE").ToString & " bytes")
         Next
         tmr.Stop()
