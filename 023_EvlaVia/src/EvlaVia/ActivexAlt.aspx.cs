@@ -7,7 +7,6 @@ using System.Web.UI;
 using System.Web.UI.WebControls;
 
 
-using JalraVex.MelranexInbox;
 using DevExpress.XtraReports.Web;
 using DevExpress.XtraReports.UI;
 

@@ -10,7 +10,6 @@ using System.Data;
 using DevExpress.Web;
 using System.Configuration;
 using System.DirectoryServices;
-using WindowsAD;
 
 namespace EvlaVia
 {

@@ -12,7 +12,6 @@ namespace EvlaVia
     using DBOperation;
     using System.IO;
     using System.Linq;
-    using EvlaVia.Resources;
     using System.Collections.Generic;
 
     /// <summary>

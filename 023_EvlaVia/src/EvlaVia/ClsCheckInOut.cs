@@ -7,7 +7,6 @@ using System.IO;
 using System.Web;
 using System.Web.UI.WebControls;
 using DevExpress.Office.Utils;
-using DevExpress.Office.PInvoke;
 using System.Web.UI;
 using DevExpress.Web.Office;
 using System.Web.UI.HtmlControls;

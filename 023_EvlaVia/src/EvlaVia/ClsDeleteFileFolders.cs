@@ -4,7 +4,6 @@ using System.Data;
 using System.Linq;
 using System.Web;
 using DBOperation;
-using EvlaVia.Resources;
 using System.IO;
 using System.Collections.Generic;
 using System.Security.Cryptography;

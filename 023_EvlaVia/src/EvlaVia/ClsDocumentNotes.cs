@@ -1,4 +1,3 @@
-using EvlaVia.Resources;
 using System;
 using System.Data.SqlClient;
 using System.Linq;

@@ -24,11 +24,6 @@ namespace EvlaVia
         public bool blnShowDynProp;
         public string strfilefolderid;
         public string Profile_Sep = "♠";
-        public enum eCalledFrom 
-        { 
-            Scanning = 0,
-            others = 1
-        }
         private eCalledFrom _CalledFrom = eCalledFrom.others;
         public bool FillAllAvailableProfiles;
         private bool blnexternaluser;

@@ -4,7 +4,6 @@ namespace EvlaVia {
     using System.Web.UI;
     using System.Web;
     using DevExpress.Web;
-    using EvlaVia.Resources;
     using DBOperation;
     using System.Globalization;
     using System.Threading;

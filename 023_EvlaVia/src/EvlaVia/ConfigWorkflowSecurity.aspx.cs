@@ -4,7 +4,6 @@ namespace EvlaVia {
     using System.Web.UI;
     using System.Web.UI.WebControls;
     using DevExpress.Web;
-    using EvlaVia.Resources;
 
     public partial class ConfigSecurity : Page
     {

@@ -1,6 +1,5 @@
 using DBOperation;
 using DevExpress.Web;
-using DevExpress.Web.Internal;
 using System;
 using System.Data;
 using System.Web;

@@ -4,7 +4,6 @@ using System.Data;
 using System.Linq;
 using System.Web;
 using System.Web.UI;
-using ElbevioBL;
 using DevExpress.Web;
 
 namespace EvlaVia

@@ -6,14 +6,11 @@ using System.Web.UI.HtmlControls;
 using System.Web.UI.WebControls;
 using System.Web.UI.WebControls.WebParts;
 using DevExpress.Web;
-using GalbeRio.Authentication;
 using DevExpress.Pdf;
 using System.Drawing.Imaging;
-using DevExpress.Office.Drawing;
 using System.IO.Compression;
 using HiQPdf;
 using DevExpress.XtraReports.UI;
-using DevExpress.XtraReports.Native.Parameters;
 using DevExpress.XtraRichEdit.Services;
 using System.Net.NetworkInformation;
 using TwoFactorAuthNet;
@@ -25,7 +22,6 @@ using DevExpress.Compression;
 using System.ServiceModel;
 using PDFSignDll;
 using DevExpress.XtraRichEdit.Model;
-using DevExpress.Office.Model;
 using DevExpress.XtraRichEdit.API.Native;
 
 namespace EvlaVia

@@ -10,7 +10,6 @@ using System.Threading;
 using System.Globalization;
 using System.Configuration;
 
-using DevExpress.Services;
 using DevExpress.Utils;
 using EvlaVia.Classes;
 

@@ -1,6 +1,5 @@
 using DevExpress.Utils.Svg;
 using DevExpress.Web;
-using DevExpress.Web.Internal;
 using System;
 using System.Collections;
 using System.Data;

@@ -10,7 +10,6 @@ using System.Collections.Generic;
 using DBOperation;
 using DevExpress.Web;
 using JalraVex.ProfileIndex;
-using JalraVex.AuditTrail;
 using obveFen;
 using System.Threading;
 using System.Globalization;

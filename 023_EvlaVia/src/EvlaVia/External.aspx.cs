@@ -11,7 +11,6 @@ using System.Data;
 using DevExpress.Web.ASPxTreeList;
 using JalraVex;
 using DevExpress.Data;
-using JalraVex.Store;
 using System.Data.SqlClient;
 using System.Drawing;
 using DBOperation;

@@ -8,7 +8,6 @@ using System.Collections;
 using System.Drawing;
 using System.Web.UI;
 using System.Web.UI.WebControls;
-using Melranex;
 using System.Linq;
 using Resources;
 
@@ -795,14 +794,14 @@ namespace EvlaVia
         #endregion
 
         #region[Set Image button for importfileslist]
-        protected void GrdAttachments_HtmlRowCreated(object sender, DevExpress.Web.ASPxGridView.ASPxGridViewTableRowEventArgs e)
+        protected void GrdAttachments_HtmlRowCreated(object sender, DevExpress.Web.ASPxGridViewTableRowEventArgs e)
         {
-            if (e.RowType == DevExpress.Web.ASPxGridView.GridViewRowType.Data)
+            if (e.RowType == DevExpress.Web.GridViewRowType.Data)
             {
                 string strUploadStatus = ((DataSet)ViewState["DSFiles"]).Tables["IMPORTFILES"].Rows[e.VisibleIndex]["UPLOADSTATUS"].ToString();
                 if (strUploadStatus != "0")//"0"-has not uploaded, "1"-succeeded upload,"2"-failed
                 {
-                    System.Web.UI.WebControls.ImageButton imgt = (System.Web.UI.WebControls.ImageButton)GrdAttachments.FindRowCellTemplateControl(e.VisibleIndex, (DevExpress.Web.ASPxGridView.GridViewDataColumn)GrdAttachments.Columns[1], "BtnRemove");
+                    System.Web.UI.WebControls.ImageButton imgt = (System.Web.UI.WebControls.ImageButton)GrdAttachments.FindRowCellTemplateControl(e.VisibleIndex, (DevExpress.Web.GridViewDataColumn)GrdAttachments.Columns[1], "BtnRemove");
                     if (imgt != null)
                     {
                         switch (strUploadStatus)

@@ -22,8 +22,6 @@ using System.Xml.Linq;
 using System.Globalization;
 
 using Microsoft.Win32;
-using Common;
-using AuditTrail;
 using JalraVex;
 
 using messages = global::Resources.messages;

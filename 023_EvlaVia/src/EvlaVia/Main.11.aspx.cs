@@ -7,15 +7,11 @@ using JalraVex;
 using DevExpress.Web;
 using System.Data;
 using System.ServiceModel;
-using DVEntities;
 using System.Drawing;
 using System.Web.Security;
 using EvlaVia.Classes;
 using System.Collections;
-using MelranexSign;
-using SIGNCERT;
 using System.IO;
-using EML_UYAP;
 
 namespace EvlaVia
 {

@@ -1,7 +1,6 @@
 using DevExpress.Web;
 using System;
 using System.Web.UI.HtmlControls;
-using DevExpress.Web.ASPxSpreadsheet.Extensions;
 using System.Collections;
 using DBOperation;
 using GalbeRio;
@@ -19,13 +18,10 @@ using Resources;
 using System.Data;
 using System.Security.Principal;
 using System.Web.UI.WebControls;
-using DevExpress.Web.Internal;
 using DevExpress.Web.ASPxSpreadsheet;
 using DevExpress.Web.ASPxHtmlEditor;
 using System.Web.Services;
-using EvlaVia.Services;
 using DevExpress.Web.ASPxTreeList;
-using DevExpress.Web.ASPxScheduler.Controls;
 using System.Drawing;
 
 namespace EvlaVia

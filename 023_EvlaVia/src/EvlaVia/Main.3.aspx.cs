@@ -33,7 +33,6 @@ using Newtonsoft.Json;
 using GalbeRio;
 using GdPicture10;
 using JalraVex.MelranexWorkflow;
-using DevExpress.Web.ASPxSpreadsheet.Export;
 using ICSharpCode.SharpZipLib.Zip;
 using System.Web.Services.Description;
 using DBOperation;

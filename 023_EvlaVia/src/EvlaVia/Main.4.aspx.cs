@@ -26,7 +26,6 @@ using System.Security.Cryptography;
 using System.Security.AccessControl;
 using DBOperation;
 using System.Security.Principal;
-using SharedComponent;
 using System.Resources;
 
 using System.Data.SqlClient;

@@ -4,8 +4,6 @@ using System.Web.UI;
 using System.Web.UI.WebControls;
 using DevExpress.Web;
 using DevExpress.Utils;
-using DataBinding.Code.DataBase;
-using DataBinding.Code;
 using DBOperation;
 using System.Configuration;
 using System.Net.Mail;

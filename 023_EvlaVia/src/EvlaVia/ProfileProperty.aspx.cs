@@ -10,8 +10,6 @@ using System.Threading;
 using DevExpress.Web;
 using DevExpress.Data;
 using System.Data.SqlClient;
-using DataBinding.Code;
-using DataBinding.Code.DataBase;
 using DevExpress.Utils;
 using DevExpress.Web.ASPxTreeList;
 using DevExpress.Data.Filtering;

@@ -1,6 +1,5 @@
 using DBOperation;
 using DevExpress.Web;
-using DevExpress.Web.Internal;
 using JalraVex.MelranexUserSettings;
 using System;
 using System.Collections;

@@ -1,5 +1,3 @@
-using DevExpress.Export.Xl;
-using DevExpress.XtraPrinting.Native;
 using System;
 using System.Collections;
 using System.Collections.Generic;

@@ -13,7 +13,6 @@ using System.IO;
 using System.Collections.Generic;
 using GalbeRio;
 using System.Text.RegularExpressions;
-using DevExpress.Data.Mask;
 using DBOperation;
 using DevExpress.Pdf;
 using System.Drawing.Drawing2D;

@@ -13,8 +13,6 @@ using System.Collections.Generic;
 using System.Web.Services;
 using System.Runtime.Serialization.Json;
 using System.IO;
-using EvlaVia.Error_Display;
-using Common;
 using System.Linq;
 using DevExpress.Web;
 using DevExpress.Web.ASPxTreeList;

@@ -4,8 +4,6 @@ using System.Web.UI.HtmlControls;
 using System.Web.Services;
 using DevExpress.Data;
 using DevExpress.Data.Filtering;
-using DevExpress.Data.Linq;
-using DevExpress.Data.Linq.Helpers;
 using DevExpress.Web;
 using System.Data;
 using DevExpress.Web.Data;

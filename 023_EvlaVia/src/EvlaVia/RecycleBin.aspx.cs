@@ -9,7 +9,6 @@ using DevExpress.Pdf;
 using System.Globalization;
 using System.Configuration;
 using System.Web.UI.WebControls;
-using DevExpress.Web.CallbackResultProperties;
 
 namespace EvlaVia
 {

@@ -19,7 +19,6 @@ using DevExpress.XtraPrinting;
 using DevExpress.XtraReports.UI;
 using JalraVex;
 using EvlaVia.Classes;
-using DVModule;
 
 namespace EvlaVia
 {

@@ -12,7 +12,6 @@ using System.Text;
 using System.Globalization;
 using System.Threading;
 using DevExpress.Web;
-using DevExpress.Web.Internal;
 using System.ServiceModel.Security.Tokens;
 using System.Resources;
 using System.Globalization;

@@ -10,7 +10,7 @@ using System.Collections;
 using System.Web.UI.HtmlControls;
 using System.Text;
 using DevExpress.Web.ASPxTreeList;
-using DevExpress.Web.ASPxEditors;
+using DevExpress.Web;
 using System.IO;
 using System.Security.Cryptography;
 

@@ -5,7 +5,6 @@ using DevExpress.Web.Data;
 using DevExpress.XtraCharts.Web;
 using DevExpress.XtraPrinting;
 using DevExpress.XtraPrintingLinks;
-using DvBLL;
 using System;
 using System.Collections.Generic;
 using System.Data;

@@ -11,7 +11,6 @@ using System.IO;
 using System.Drawing.Imaging;
 
 using System.Data.SqlClient;
-using DevExpress.BarCodes;
 using DevExpress.Drawing;
 using System.Drawing;
 using System.Text.RegularExpressions;

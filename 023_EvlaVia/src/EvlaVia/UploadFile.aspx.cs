@@ -11,11 +11,8 @@ using System.Web.UI.HtmlControls;
 using System.Threading;
 using System.Globalization;
 using System.IO;
-using DevExpress.Docs;
-using DevExpress.CodeParser;
 using DBOperation;
 using JalraVex;
-using DBOperation.Common;
 using System.Data.SqlClient;
 
 namespace EvlaVia

@@ -22,7 +22,6 @@ using JalraVex.MelranexWorkflow;
  
 using DevExpress.Utils;
 using DevExpress.Web;
-using DevExpress.Web.Internal;
 using DevExpress.Web.Data;
 using DevExpress.Data;
 

@@ -9,7 +9,6 @@ using System.Data.SqlTypes;
 using System.Collections;
 using JalraVex;
 using JalraVex.MelranexWorkflow;
-using MelraNexGlobal;
 using System.Threading;
 using System.Configuration;
 

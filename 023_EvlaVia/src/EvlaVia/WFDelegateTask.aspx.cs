@@ -13,7 +13,6 @@ using DBOperation;
 using System.IO;
 using JalraVex;
 using JalraVex.MelranexWorkflow;
-using MelraNexGlobal;
 
 namespace EvlaVia
 {

@@ -19,9 +19,6 @@ using JalraVex.MelranexDashboard;
 using System.Data.SqlClient;
 using DevExpress.Web;
 using DevExpress.Data;
-using DevExpress.Xpo;
-using DevExpress.Web.Rendering;
-using DevExpress.Web.Bootstrap;
 using System.Security.Principal;
 using System.IdentityModel.Tokens;
 using System.Drawing;
@@ -31,7 +28,6 @@ using System.Diagnostics.Eventing.Reader;
 using DBOperation;
 using System.Runtime.InteropServices.ComTypes;
 using System.Web.Hosting;
-using DVPublicLibrary;
 using DevExpress.XtraEditors;
 
 

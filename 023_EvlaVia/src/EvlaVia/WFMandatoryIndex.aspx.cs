@@ -16,9 +16,6 @@ using JalraVex.MelranexDashboard;
 using System.Data.SqlClient;
 using DevExpress.Web;
 using DevExpress.Data;
-using DevExpress.Xpo;
-using DevExpress.Web.Rendering;
-using DevExpress.Web.Bootstrap;
 using System.Security.Principal;
 using System.IdentityModel.Tokens;
 using System.Net.Security;
@@ -28,7 +25,6 @@ using DBOperation;
 using System.Runtime.InteropServices.ComTypes;
 using System.Web.Hosting;
 using JalraVex.ProfileIndex;
-using DVPublicLibrary;
 
 
 namespace EvlaVia

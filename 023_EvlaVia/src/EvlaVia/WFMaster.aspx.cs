@@ -1,7 +1,6 @@
 using System;
 using System.Web;
 using System.Web.UI;
-using DevExpress.Data.ODataLinq.Helpers;
 using DevExpress.Web;
 
 namespace EvlaVia

@@ -15,9 +15,7 @@ using System.Web.UI;
 using System.IO;
 using JalraVex;
 using DevExpress.Web;
-using DevExpress.Utils.DPI;
 using DevExpress.XtraPrinting;
-using DevExpress.XtraPrinting.Native;
 using DevExpress.Web.ASPxTreeList;
 
 namespace EvlaVia

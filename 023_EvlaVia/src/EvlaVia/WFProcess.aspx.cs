@@ -10,17 +10,15 @@ using System.Web.Services;
 using System.Web.UI;
 using System.Web.UI.WebControls;
 using System.Data;
-using DevExpress.Web.ASPxGridView;
+using DevExpress.Web;
 using System.IO;
-using DevExpress.Web.ASPxMenu;
+using DevExpress.Web;
 using DevExpress.Web.ASPxTreeList;
-using DevExpress.Web.ASPxEditors;
+using DevExpress.Web;
 using DevExpress.Data;
 using System.Net.Mail;
-using DevExpress.Web.ASPxUploadControl;
-using DevExpress.Web.ASPxPopupControl;
-using ChilkatRor;
-using JalraVex.PDFConverter;
+using DevExpress.Web;
+using DevExpress.Web;
 
 
 namespace EvlaVia
@@ -466,7 +464,7 @@ namespace EvlaVia
                     for (int j = 0; j <= strtext.Length - 1; j++)
                     {
 
-                        DevExpress.Web.ASPxMenu.MenuItem mnuChild = new DevExpress.Web.ASPxMenu.MenuItem();
+                        DevExpress.Web.MenuItem mnuChild = new DevExpress.Web.MenuItem();
                         mnuChild.Text = strtext[j].ToString();
                         mnuChild.Name = strid[j].ToString();
 
@@ -567,7 +565,7 @@ namespace EvlaVia
             }
         }
 
-        protected void cbPnlMenu_Callback(object sender, DevExpress.Web.ASPxClasses.CallbackEventArgsBase e)
+        protected void cbPnlMenu_Callback(object sender, DevExpress.Web.CallbackEventArgsBase e)
         {
             try
             {

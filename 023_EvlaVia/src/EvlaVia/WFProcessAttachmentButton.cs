@@ -1,8 +1,8 @@
 using System;
 using System.Web;
 using System.Web.UI;
-using DevExpress.Web.ASPxGridView;
-using DevExpress.Web.ASPxEditors;
+using DevExpress.Web;
+using DevExpress.Web;
 
 namespace EvlaVia
 {

@@ -13,7 +13,6 @@ using DevExpress.XtraPrinting;
 using DevExpress.Web.Office;
 using DevExpress.Spreadsheet;
 using DevExpress.XtraRichEdit;
-using DevExpress.XtraPrinting.HtmlExport;
 using DevExpress.XtraPrinting.BarCode;
 namespace EvlaVia
 {

@@ -11,9 +11,7 @@ using System.Web.UI.WebControls.WebParts;
 using System.Xml.Linq;
 using System.Collections.Generic;
 using DevExpress.Web; using DevExpress.Web.Internal;
-using DevExpress.Office.History;
 
-using DevExpress.Office.Import;
 
 using System.Web.SessionState;
 namespace EvlaVia

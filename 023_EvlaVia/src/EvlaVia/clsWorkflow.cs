@@ -9,10 +9,8 @@ using System.Web.UI.HtmlControls;
 using System.Web.UI.WebControls;
 using System.Web.UI.WebControls.WebParts;
 using System.IO;
-using EvlaVia.Resources;
 using DevExpress.Web;
 using DevExpress.Utils;
-using DevExpress.Export;
 using DevExpress.XtraPrinting;
 using JalraVex.MelranexUserSettings;
 

@@ -1,4 +1,3 @@
-using exDMS.DBOperations;
 using System;
 using System.Collections.Generic;
 using System.Configuration;

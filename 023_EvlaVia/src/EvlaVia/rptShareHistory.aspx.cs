@@ -10,7 +10,6 @@ using System.Web.UI;
 using System.Web.UI.WebControls;
 using System.Web.UI.WebControls.WebParts;
 using System.Web.UI.HtmlControls;
-using JalraVex.DOperations;
 using DBOperation;
 using JalraVex;
 using DevExpress.XtraReports.UI;

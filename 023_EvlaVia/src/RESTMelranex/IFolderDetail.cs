@@ -1,8 +1,6 @@
 using System;
 using System.Data.SqlClient;
-using AppLogger;
 
-using DVConstants;
 using JalraVex;
 using GalbeRio;
 using System.Web;

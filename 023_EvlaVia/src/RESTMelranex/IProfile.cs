@@ -1,9 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Data.SqlClient;
-using AppLogger;
 
-using DVConstants;
 using JalraVex;
 using GalbeRio;
 using System.Web;

@@ -1,7 +1,5 @@
 using System;
 using System.Data.SqlClient;
-using AppLogger;
-using DVConstants;
 using JalraVex;
 using GalbeRio;
 using System.Web;

@@ -4,7 +4,6 @@ using System.ServiceModel;
 using System.ServiceModel.Web;
 using System.ServiceModel.Activation;
 using System.ServiceModel.Channels;
-using DVDataLog;
 using DevExpress.XtraEditors;
 using Newtonsoft.Json;
 using System.Web;
@@ -19,7 +18,6 @@ using System.Linq;
 using System.Net.NetworkInformation;
 using Svg;
 using System.Drawing.Imaging;
-using Utils;
 using System.Collections.Generic;
 using System.Web.ModelBinding;
 using Microsoft.CSharp;
@@ -27,7 +25,6 @@ using System.CodeDom.Compiler;
 
 using System.Management;
 
-using DevExpress.XtraScheduler.Commands;
 using System.Data.OleDb;
 using System.Xml.Serialization;
 using DevExpress.Data.Filtering;
@@ -36,13 +33,9 @@ using System.Web.UI;
 using ListItem = System.Collections.Generic.List<string>;
 using System.DirectoryServices;
 using Microsoft.Win32;
-using Microsoft.Exchange.WebServices.Auth;
-using Microsoft.CodeDom.Providers.DotNetCompilerPlatform;
 using System.Net.Http;
-using DevExpress.Data.Extensions.DataContainerExtension;
 using System.Collections.Concurrent;
 using DevExpress.Pdf;
-using DevExpress.Xpo;
 using Resources;
 namespace RESTMelranex
 {

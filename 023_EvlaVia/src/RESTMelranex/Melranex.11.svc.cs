@@ -11,23 +11,8 @@ namespace RESTMelranex
     /// <summary>
     /// Melranex Restfull Services
     /// </summary>
-    [AspNetCompatibilityRequirements(RequirementsMode = AspNetCompatibilityRequirementsMode.Allowed)]
-    public class Melranex : IAuthentication, IUserDetail, IFileDetail, IProfile, IFolderDetail, IFillFolderFile, ISearch, IImport, IDownload, IDelete, IFillWorkFlow, IProfile_extended, IProfile_mappings
+    public partial class Melranex : IAuthentication, IUserDetail, IFileDetail, IProfile, IFolderDetail, IFillFolderFile, ISearch, IImport, IDownload, IDelete, IFillWorkFlow, IProfile_extended, IProfile_mappings
     {
-        DBOperation.clsSQLDBOperation DB = null;
-        public string connStr;
-        public string InvalidTokenResponse;
-        public string common_exception_msg;
-        public string common_success_msg;
-        public string blnak_data_msg;
-        string ResponseFormat;
-        CultureInfo Ci;
-        ArrayList arrParam;
-        ArrayList arrValue;
-        ArrayList arrType;
-        ArrayList arrReturn;
-        ArrayList arrDbType;
-        ArrayList arrSize;
         ArrayList arrResponse;
         public SearchMembers SearchByText(string TokenID, string Text, string LookIn = "", string SearchFor = "", string SearchPhrase = "")
         {

@@ -14,7 +14,6 @@ using System.Xml.Serialization;
 using HiQPdf;
 using System.Threading.Tasks;
 using JalraVex;
-using DevExpress.CodeParser;
 using System.Dynamic;
 
 namespace RESTMelranex

@@ -26,9 +26,6 @@ using TwoFactorAuthNet;
 using System.Net.Mail;
 using System.Net.Cache;
 using System.Data.SqlTypes;
-using ObveFen;
-using static JalraVex.Common;
-using static JalraVex.Service;
 
 namespace RESTMelranex
 {

@@ -21,9 +21,7 @@ using System.ServiceModel;
 using System.ServiceModel.Channels;
 
 using System.ServiceModel.Web;
-using DevExpress.Data.Async.Helpers;
 
-using MelraNexAPI;
 
 using TwoFactorAuthNet;
 namespace RESTMelranex

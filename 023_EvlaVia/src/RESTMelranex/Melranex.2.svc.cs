@@ -4,34 +4,17 @@ using System.Linq;
 using System.IO;
 using System.Web.Services;
 using System.Data;
-using DevExpress.Docs;
-using DevExpress.XtraRichEdit.Import.Html;
 using DevExpress.XtraPrintingLinks;
 using DevExpress.XtraPrinting;
 using DevExpress.XtraReports.UI;
-using DevExpress.XtraExport;
 using System.Collections;
 using System.ServiceModel.Activation;
 using EvlaVia;
 
 namespace RESTMelranex
 {
-    [AspNetCompatibilityRequirements(RequirementsMode = AspNetCompatibilityRequirementsMode.Allowed)]
-    public class Melranex : IAuthentication, IUserDetail, IFileDetail, IProfile, IFolderDetail, IFillFolderFile, ISearch, IImport, IDownload, IDelete, IFillWorkFlow, IProfile_extended, IProfile_mappings
+    public partial class Melranex : IAuthentication, IUserDetail, IFileDetail, IProfile, IFolderDetail, IFillFolderFile, ISearch, IImport, IDownload, IDelete, IFillWorkFlow, IProfile_extended, IProfile_mappings
     {
-        private DBOperation.clsSQLDBOperation DB;
-        public string connStr;
-        public string InvalidTokenResponse;
-        public string common_exception_msg;
-        public string common_success_msg;
-        public string blnak_data_msg;
-        public string common_security_msg;
-
-        private String ResponseFormat;
-        private ArrayList arrParam;
-        private ArrayList arrValue;
-        private ArrayList arrResponse;
-
         public CreateUserReturn UpdateSecurity(CreateSecutiryFolder obj)
         {
             try

@@ -11,7 +11,6 @@ using System.Linq;
 using System.Resources;
 using DBOperation;
 using JalraVex;
-using DvConfigDetail;
 using GalbeRio;
 using DevExpress.XtraRichEdit;
 using DevExpress.XtraRichEdit.Export;

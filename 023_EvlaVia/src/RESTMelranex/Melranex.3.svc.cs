@@ -1,17 +1,9 @@
 using DBOperation;
-using DevExpress.Charts.Model;
-using DevExpress.Web.Internal;
 using JalraVex;
-using MelranexGlobalURL;
 using EvlaVia;
-using EvlaVia.APIFileCollaboration;
-using EvlaVia.APIFileLogExtended;
-using DVPerCls;
 using HiQPdf;
 using Microsoft.Win32;
 using Newtonsoft.Json;
-using RESTMelranex.APIUsers;
-using RESTMelranex.LegalHold;
 using System;
 using System.Collections;
 using System.Collections.Generic;

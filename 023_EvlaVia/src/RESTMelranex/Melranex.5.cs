@@ -10,7 +10,6 @@ using System.ServiceModel.Activation;
 using System.ServiceModel.Configuration;
 using System.ServiceModel.Web;
 using System.Web.Compilation;
-using Global.util;
 
 namespace RESTMelranex
 {

@@ -1,7 +1,3 @@
-using DevExpress.CodeParser;
-using DevExpress.XtraPrinting.Export.Web;
-using DevExpress.XtraReports.Native.Parameters;
-using DevExpress.XtraReports.Native.Wizard;
 using DevExpress.XtraReports.UI;
 using DBOperation;
 using EvlaVia;

@@ -15,8 +15,6 @@ using System.Security.Cryptography;
 using System.ServiceModel.Web;
 using System.ServiceModel.Activation;
 using System.DirectoryServices;
-using DevExpress.XtraRichEdit.Commands.Internal;
-using DevExpress.CodeParser;
 namespace RESTMelranex
 {
     public partial class Melranex : IAuthentication, IUserDetail, IFileDetail, IProfile, IFolderDetail, IFillFolderFile, ISearch, IImport, IDownload, IDelete, IFillWorkFlow, IProfile_extended, IProfile_mappings

@@ -15,13 +15,10 @@ using System.Xml.Serialization;
 using System.Drawing.Imaging;
 using Svg;
 
-using Weldetor;
 using BL = JalraVex;
 
-using dv;
 
 using TwoFactorAuthNet;
-using DevExpress.Docs;
 
 namespace RESTMelranex
 {

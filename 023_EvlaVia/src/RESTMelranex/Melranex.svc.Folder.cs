@@ -5,11 +5,9 @@ using System.Collections.Generic;
 using System.Data;
 using System.Data.SqlClient;
 using System.ServiceModel.Web;
-using EvlaVia.MResource;
 using System.ServiceModel;
 using System.ServiceModel.Activation;
 using System.ServiceModel.Channels;
-using CommonClassLibrary.MResource;
 using System.Xml.XPath;
 using EvlaVia;
 namespace RESTMelranex

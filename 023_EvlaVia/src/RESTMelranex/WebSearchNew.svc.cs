@@ -1,5 +1,4 @@
 using DBOperation;
-using DVAPL;
 using System;
 using System.Runtime.Serialization;
 using System.ServiceModel;

@@ -16,7 +16,6 @@ using System.Threading;
 using DBOperation;
 using DevExpress.Web;
 using System.Drawing;
-using DevExpress.Services;
 using System.Web.Services;
 using DevExpress.XtraPrinting;
 using System.Net.Mail;

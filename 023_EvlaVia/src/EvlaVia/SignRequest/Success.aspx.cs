@@ -11,7 +11,6 @@ using System.IO;
 using DevExpress.Compression;
 using DevExpress.XtraPrinting;
 
-using EvlaVia.Resources;
 namespace EvlaVia.SignRequest
 {
     public partial class Success : System.Web.UI.Page

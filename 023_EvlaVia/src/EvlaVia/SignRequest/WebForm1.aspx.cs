@@ -6,7 +6,6 @@ using System.Collections;
 using DevExpress.Utils;
 using System.Web.Configuration;
 using System.Data.Odbc;
-using DevExpress.Web.Internal;
 using System.Web.UI;
 using System.Web.UI.HtmlControls;
 using System.Web.Services;

@@ -1,0 +1,66 @@
+// Stand-in for DevExpress's ASP.NET event argument types and small helper types that the pages handle.
+using System;
+using System.Web.UI;
+using System.Web.UI.WebControls;
+
+namespace DevExpress.Web
+{
+    public class CustomColumnSortEventArgs : EventArgs
+    {
+        public CustomColumnSortEventArgs(GridViewColumn column, object value1, object value2) { Column = column; Value1 = value1; Value2 = value2; }
+        public GridViewColumn Column { get; }
+        public object Value1 { get; }
+        public object Value2 { get; }
+        public int Result { get; set; }
+        public bool Handled { get; set; }
+    }
+    public class FileUploadCompleteEventArgs : EventArgs
+    {
+        public FileUploadCompleteEventArgs(UploadedFile file) { UploadedFile = file; }
+        public UploadedFile UploadedFile { get; }
+        public string CallbackData { get; set; }
+        public string ErrorText { get; set; }
+        public bool IsValid { get; set; } = true;
+    }
+    public class UploadedFile
+    {
+        readonly System.Web.HttpPostedFile file;
+        public UploadedFile(System.Web.HttpPostedFile file) { this.file = file; }
+        public string FileName { get { return file == null ? "" : System.IO.Path.GetFileName(file.FileName); } }
+        public long ContentLength { get { return file == null ? 0 : file.ContentLength; } }
+        public string ContentType { get { return file?.ContentType; } }
+        public bool IsValid { get { return file != null && file.ContentLength > 0; } }
+        public System.IO.Stream FileContent { get { return file?.InputStream; } }
+        public byte[] FileBytes { get { if (file == null) return new byte[0]; var b = new byte[file.ContentLength]; file.InputStream.Position = 0; file.InputStream.Read(b, 0, b.Length); return b; } }
+        public void SaveAs(string path) { file.SaveAs(path); }
+    }
+    public class TabControlEventArgs : EventArgs
+    {
+        public TabControlEventArgs(TabPage tab) { Tab = tab; }
+        public TabPage Tab { get; }
+    }
+    public class TabPage { public string Name { get; set; } public string Text { get; set; } public bool Visible { get; set; } = true; public bool ClientVisible { get; set; } = true; }
+    public class GridViewEditFormTemplateContainer : Control { }
+    public class DataViewItemCommandEventArgs : EventArgs
+    {
+        public DataViewItemCommandEventArgs(object item, object source, EventArgs args) { Item = item; CommandSource = source; CommandArgs = args; }
+        public object Item { get; }
+        public object CommandSource { get; }
+        public EventArgs CommandArgs { get; }
+    }
+    public class ASPxGridViewEditorEventArgs : EventArgs { public GridViewDataColumn Column { get; set; } public WebControl Editor { get; set; } public object Value { get; set; } public int VisibleIndex { get; set; } public object KeyValue { get; set; } }
+    public class ASPxGridViewClientJSPropertiesEventArgs : EventArgs { public System.Collections.Generic.Dictionary<string, object> Properties { get; } = new System.Collections.Generic.Dictionary<string, object>(); }
+    public class ASPxGridViewExportRenderingEventArgs : EventArgs { public GridViewDataColumn Column { get; set; } public object Value { get; set; } public string Text { get; set; } public GridViewRowType RowType { get; set; } public int VisibleIndex { get; set; } }
+    public class ASPxGridViewCustomButtonCallbackEventArgs : EventArgs { public string ButtonID { get; set; } public int VisibleIndex { get; set; } }
+    public class ASPxGridViewColumnDataEventArgs : EventArgs { public GridViewColumn Column { get; set; } public int ListSourceRowIndex { get; set; } public object Value { get; set; } public bool IsGetData { get; set; } }
+    public class ASPxEdit : WebControl { public object Value { get; set; } }
+}
+
+namespace DevExpress.Web.Data
+{
+    using System.Collections.Specialized;
+    public class ASPxDataInsertingEventArgs : System.ComponentModel.CancelEventArgs { public OrderedDictionary NewValues { get; } = new OrderedDictionary(); }
+    public class ASPxDataUpdatingEventArgs : System.ComponentModel.CancelEventArgs { public OrderedDictionary Keys { get; } = new OrderedDictionary(); public OrderedDictionary OldValues { get; } = new OrderedDictionary(); public OrderedDictionary NewValues { get; } = new OrderedDictionary(); }
+    public class ASPxDataDeletingEventArgs : System.ComponentModel.CancelEventArgs { public OrderedDictionary Keys { get; } = new OrderedDictionary(); public OrderedDictionary Values { get; } = new OrderedDictionary(); }
+    public class ASPxDataValidationEventArgs : EventArgs { public OrderedDictionary Keys { get; } = new OrderedDictionary(); public OrderedDictionary NewValues { get; } = new OrderedDictionary(); public string RowError { get; set; } public bool IsNewRow { get; set; } }
+}

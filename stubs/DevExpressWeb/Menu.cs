@@ -1,0 +1,94 @@
+// Stand-in for DevExpress's ASPxMenu and ASPxPopupMenu: a list of items (nested) rendered as links that post back
+// the item's name; ItemClick is raised on the server for it.
+using System;
+using System.Collections.Generic;
+using System.Web.UI;
+using System.Web.UI.WebControls;
+
+namespace DevExpress.Web
+{
+    public class ItemImageProperties { public string Url { get; set; } public Unit Width { get; set; } public Unit Height { get; set; } }
+
+    public class MenuItem
+    {
+        public MenuItem() { Items = new MenuItemCollection(this); }
+        public MenuItem(string text) : this() { Text = text; }
+        public MenuItem(string text, string name) : this(text) { Name = name; }
+        public MenuItem(string text, string name, string imageUrl) : this(text, name) { Image.Url = imageUrl; }
+        public string Name { get; set; }
+        public string Text { get; set; }
+        public string ToolTip { get; set; }
+        public string NavigateUrl { get; set; }
+        public bool Visible { get; set; } = true;
+        public bool Enabled { get; set; } = true;
+        public bool ClientVisible { get; set; } = true;
+        public bool ClientEnabled { get; set; } = true;
+        public bool BeginGroup { get; set; }
+        public object DataItem { get; set; }
+        public ItemImageProperties Image { get; } = new ItemImageProperties();
+        public MenuItemCollection Items { get; }
+        public MenuItem Parent { get; internal set; }
+        public int Index { get { return Parent == null ? -1 : Parent.Items.IndexOf(this); } }
+    }
+
+    public class MenuItemCollection : Collection<MenuItem>
+    {
+        readonly MenuItem owner;
+        public MenuItemCollection() { }
+        internal MenuItemCollection(MenuItem owner) { this.owner = owner; }
+        public MenuItem Add(string text) { var i = new MenuItem(text); Add(i); return i; }
+        public MenuItem Add(string text, string name) { var i = new MenuItem(text, name); Add(i); return i; }
+        public MenuItem Add(string text, string name, string imageUrl) { var i = new MenuItem(text, name, imageUrl); Add(i); return i; }
+        public MenuItem FindByName(string name)
+        {
+            foreach (var i in this) { if (i.Name == name) return i; var f = i.Items.FindByName(name); if (f != null) return f; }
+            return null;
+        }
+        public MenuItem FindByText(string text)
+        {
+            foreach (var i in this) { if (i.Text == text) return i; var f = i.Items.FindByText(text); if (f != null) return f; }
+            return null;
+        }
+        protected override void InsertItem(int index, MenuItem item) { item.Parent = owner; base.InsertItem(index, item); }
+    }
+
+    public class MenuItemEventArgs : EventArgs
+    {
+        public MenuItemEventArgs(MenuItem item) { Item = item; }
+        public MenuItem Item { get; }
+    }
+    public delegate void MenuItemEventHandler(object source, MenuItemEventArgs e);
+
+    public class ASPxMenuBase : ASPxWebControl, IPostBackEventHandler
+    {
+        public ASPxMenuBase() : base(HtmlTextWriterTag.Div) { }
+        public MenuItemCollection Items { get; } = new MenuItemCollection();
+        public event MenuItemEventHandler ItemClick;
+        public bool AutoPostBack { get; set; }
+        public void RaisePostBackEvent(string eventArgument)
+        {
+            var item = Items.FindByName(eventArgument);
+            if (item != null) ItemClick?.Invoke(this, new MenuItemEventArgs(item));
+        }
+        protected override void RenderContents(HtmlTextWriter writer) { RenderItems(writer, Items); }
+        void RenderItems(HtmlTextWriter w, MenuItemCollection items)
+        {
+            w.RenderBeginTag(HtmlTextWriterTag.Ul);
+            foreach (var i in items)
+            {
+                if (!i.Visible) continue;
+                w.AddAttribute("data-item-name", i.Name ?? "");
+                w.RenderBeginTag(HtmlTextWriterTag.Li);
+                w.AddAttribute(HtmlTextWriterAttribute.Href, !string.IsNullOrEmpty(i.NavigateUrl) ? i.NavigateUrl : Page.ClientScript.GetPostBackClientHyperlink(this, i.Name ?? ""));
+                w.RenderBeginTag(HtmlTextWriterTag.A);
+                w.WriteEncodedText(i.Text ?? i.Name ?? "");
+                w.RenderEndTag();
+                if (i.Items.Count > 0) RenderItems(w, i.Items);
+                w.RenderEndTag();
+            }
+            w.RenderEndTag();
+        }
+    }
+    public class ASPxMenu : ASPxMenuBase { }
+    public class ASPxPopupMenu : ASPxMenuBase { public string PopupElementID { get; set; } }
+}

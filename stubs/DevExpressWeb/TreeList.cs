@@ -1,0 +1,175 @@
+// Stand-in for DevExpress's ASPxTreeList: nodes (built directly or in virtual mode from the page's handlers) rendered
+// as nested lists whose names post back; the custom callback and focused node reach the code-behind.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Web.UI;
+using System.Web.UI.WebControls;
+using DevExpress.Web;
+
+namespace DevExpress.Web.ASPxTreeList
+{
+    public class TreeListNode
+    {
+        internal readonly Dictionary<string, object> values = new Dictionary<string, object>();
+        public TreeListNode(string key) { Key = key; }
+        public string Key { get; }
+        public object DataItem { get; set; }
+        public bool Expanded { get; set; }
+        public bool Selected { get; set; }
+        public bool AllowSelect { get; set; } = true;
+        public bool HasChildren { get; set; }
+        public TreeListNode ParentNode { get; internal set; }
+        public List<TreeListNode> ChildNodes { get; } = new List<TreeListNode>();
+        public object this[string field] { get { object v; return values.TryGetValue(field, out v) ? v : null; } set { values[field] = value; } }
+        public object GetValue(string field) { return this[field]; }
+        public void SetValue(string field, object value) { this[field] = value; }
+    }
+
+    public class TreeListVirtualModeCreateChildrenEventArgs : EventArgs
+    {
+        public TreeListVirtualModeCreateChildrenEventArgs(object nodeObject) { NodeObject = nodeObject; }
+        public object NodeObject { get; }
+        public IList Children { get; set; }
+    }
+    public class TreeListVirtualModeNodeCreatingEventArgs : EventArgs
+    {
+        internal readonly Dictionary<string, object> values = new Dictionary<string, object>();
+        public TreeListVirtualModeNodeCreatingEventArgs(object nodeObject) { NodeObject = nodeObject; }
+        public object NodeObject { get; }
+        public object NodeKeyValue { get; set; }
+        public bool IsLeaf { get; set; }
+        public void SetNodeValue(string field, object value) { values[field] = value; }
+    }
+    public class TreeListVirtualNodeEventArgs : EventArgs
+    {
+        public TreeListVirtualNodeEventArgs(TreeListNode node, object nodeObject) { Node = node; NodeObject = nodeObject; }
+        public TreeListNode Node { get; }
+        public object NodeObject { get; }
+    }
+    public class TreeListCustomCallbackEventArgs : EventArgs
+    {
+        public TreeListCustomCallbackEventArgs(string argument) { Argument = argument; }
+        public string Argument { get; }
+    }
+    public class TreeListCustomNodeSortEventArgs : EventArgs
+    {
+        public TreeListCustomNodeSortEventArgs(TreeListNode node1, TreeListNode node2) { Node1 = node1; Node2 = node2; }
+        public TreeListNode Node1 { get; }
+        public TreeListNode Node2 { get; }
+        public int Result { get; set; }
+        public bool Handled { get; set; }
+    }
+    public class TreeListHtmlRowEventArgs : EventArgs
+    {
+        public TreeListHtmlRowEventArgs(TreeListNode node, TableRow row) { Node = node; Row = row; }
+        public TreeListNode Node { get; }
+        public string NodeKey { get { return Node?.Key; } }
+        public TableRow Row { get; }
+        public object GetValue(string field) { return Node?[field]; }
+    }
+    public class TreeListHtmlDataCellEventArgs : EventArgs
+    {
+        public TreeListHtmlDataCellEventArgs(TreeListNode node, TableCell cell, TreeListDataColumn column) { Node = node; Cell = cell; Column = column; }
+        public TreeListNode Node { get; }
+        public string NodeKey { get { return Node?.Key; } }
+        public TableCell Cell { get; }
+        public TreeListDataColumn Column { get; }
+        public object CellValue { get { return Node?[Column?.FieldName ?? ""]; } }
+        public object GetValue(string field) { return Node?[field]; }
+    }
+    public class TreeListDataColumn { public string FieldName { get; set; } public string Caption { get; set; } public bool Visible { get; set; } = true; }
+
+    public delegate void TreeListVirtualModeCreateChildrenEventHandler(object sender, TreeListVirtualModeCreateChildrenEventArgs e);
+    public delegate void TreeListVirtualModeNodeCreatingEventHandler(object sender, TreeListVirtualModeNodeCreatingEventArgs e);
+    public delegate void TreeListVirtualNodeEventHandler(object sender, TreeListVirtualNodeEventArgs e);
+    public delegate void TreeListCustomCallbackEventHandler(object sender, TreeListCustomCallbackEventArgs e);
+    public delegate void TreeListHtmlRowEventHandler(object sender, TreeListHtmlRowEventArgs e);
+    public delegate void TreeListHtmlDataCellEventHandler(object sender, TreeListHtmlDataCellEventArgs e);
+
+    public class ASPxTreeList : ASPxWebControl, IPostBackEventHandler
+    {
+        readonly List<TreeListNode> roots = new List<TreeListNode>();
+        readonly Dictionary<string, TreeListNode> all = new Dictionary<string, TreeListNode>();
+        public ASPxTreeList() : base(HtmlTextWriterTag.Div) { }
+        public object DataSource { get; set; }
+        public string KeyFieldName { get; set; }
+        public string ParentFieldName { get; set; }
+        public List<TreeListDataColumn> Columns { get; } = new List<TreeListDataColumn>();
+        public TreeListNode FocusedNode { get; private set; }
+        public event TreeListVirtualModeCreateChildrenEventHandler VirtualModeCreateChildren;
+        public event TreeListVirtualModeNodeCreatingEventHandler VirtualModeNodeCreating;
+        public event TreeListVirtualNodeEventHandler VirtualModeNodeCreated;
+        public event TreeListCustomCallbackEventHandler CustomCallback;
+        public event TreeListHtmlRowEventHandler HtmlRowPrepared;
+        public event TreeListHtmlDataCellEventHandler HtmlDataCellPrepared;
+        public event EventHandler FocusedNodeChanged;
+
+        public TreeListNode FindNodeByKeyValue(string key) { TreeListNode n; return key != null && all.TryGetValue(key, out n) ? n : null; }
+        public void RefreshVirtualTree() { roots.Clear(); all.Clear(); }
+        public void ExpandAll() { foreach (var n in all.Values) n.Expanded = true; }
+        public void CollapseAll() { foreach (var n in all.Values) n.Expanded = false; }
+        public List<TreeListNode> GetSelectedNodes() { var l = new List<TreeListNode>(); foreach (var n in all.Values) if (n.Selected) l.Add(n); return l; }
+        public IEnumerable<TreeListNode> Nodes { get { return roots; } }
+
+        List<TreeListNode> CreateChildren(object parentObject, TreeListNode parent, int depth)
+        {
+            var list = new List<TreeListNode>();
+            if (VirtualModeCreateChildren == null || depth > 1 && (parent == null || !parent.Expanded)) return list;
+            var a = new TreeListVirtualModeCreateChildrenEventArgs(parentObject);
+            VirtualModeCreateChildren(this, a);
+            if (a.Children == null) return list;
+            foreach (object child in a.Children)
+            {
+                var c = new TreeListVirtualModeNodeCreatingEventArgs(child);
+                VirtualModeNodeCreating?.Invoke(this, c);
+                var node = new TreeListNode(Convert.ToString(c.NodeKeyValue)) { DataItem = child, ParentNode = parent, HasChildren = !c.IsLeaf };
+                foreach (var kv in c.values) node[kv.Key] = kv.Value;
+                all[node.Key] = node;
+                VirtualModeNodeCreated?.Invoke(this, new TreeListVirtualNodeEventArgs(node, child));
+                list.Add(node);
+            }
+            return list;
+        }
+
+        protected override void OnPreRender(EventArgs e)
+        {
+            if (roots.Count == 0) roots.AddRange(CreateChildren(null, null, 0));
+            base.OnPreRender(e);
+        }
+
+        public void RaisePostBackEvent(string eventArgument)
+        {
+            if (eventArgument != null && eventArgument.StartsWith("FOCUS|"))
+            {
+                if (roots.Count == 0) roots.AddRange(CreateChildren(null, null, 0));
+                FocusedNode = FindNodeByKeyValue(eventArgument.Substring(6));
+                if (FocusedNode != null && FocusedNode.HasChildren) { FocusedNode.Expanded = true; FocusedNode.ChildNodes.AddRange(CreateChildren(FocusedNode.DataItem, FocusedNode, 2)); }
+                FocusedNodeChanged?.Invoke(this, EventArgs.Empty);
+            }
+            else CustomCallback?.Invoke(this, new TreeListCustomCallbackEventArgs(eventArgument));
+        }
+
+        protected override void RenderContents(HtmlTextWriter writer) { RenderNodes(writer, roots); }
+        void RenderNodes(HtmlTextWriter w, List<TreeListNode> nodes)
+        {
+            w.RenderBeginTag(HtmlTextWriterTag.Ul);
+            foreach (var n in nodes)
+            {
+                var row = new TableRow();
+                HtmlRowPrepared?.Invoke(this, new TreeListHtmlRowEventArgs(n, row));
+                w.AddAttribute("data-key", n.Key);
+                w.RenderBeginTag(HtmlTextWriterTag.Li);
+                w.AddAttribute(HtmlTextWriterAttribute.Href, Page.ClientScript.GetPostBackClientHyperlink(this, "FOCUS|" + n.Key));
+                w.RenderBeginTag(HtmlTextWriterTag.A);
+                object text = Columns.Count > 0 ? n[Columns[0].FieldName] : null;
+                if (text == null) foreach (var v in n.values.Values) { text = v; break; }
+                w.WriteEncodedText(Convert.ToString(text ?? n.Key));
+                w.RenderEndTag();
+                if (n.ChildNodes.Count > 0) RenderNodes(w, n.ChildNodes);
+                w.RenderEndTag();
+            }
+            w.RenderEndTag();
+        }
+    }
+}
