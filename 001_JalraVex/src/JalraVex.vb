@@ -210,6 +210,7 @@ Public Enum SYSTEMNOFICATIONTYPE
     NEWNOTEOUT
     NEWEVENT
     OTHEREVENT
+    NEWEFORM
 End Enum
 
 Public Enum SaveMode

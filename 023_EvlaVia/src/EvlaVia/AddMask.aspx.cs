@@ -2,7 +2,6 @@ using System;
 using System.Data;
 using System.Linq;
 using DBOperation;
-using DevExpress.Data.Filtering;
 using DevExpress.Web;
 
 using System.Web.UI;

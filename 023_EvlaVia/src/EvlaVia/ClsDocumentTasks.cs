@@ -166,7 +166,7 @@ namespace EvlaVia
                     string TOUSERID = objsqlDB.cmdExecuteScalar("SELECT TASKTITLE FROM TASKROUTING WHERE TASKID='"+EscapeSql(TaskId)+"'",false).ToString();
                     // The notification text is rebuilt from the resource rather than taken from
                     // events. This keeps it equal to the note text above.
-                    CreateNotification(TaskId, Userid, TOUSERID, Resources.Resource.TaskEvent_MarkDoneBy + " " + strevent, SystemNoficationType.NewEvent);
+                    CreateNotification(TaskId, Userid, TOUSERID, Resources.Resource.TaskEvent_MarkDoneBy + " " + strevent, JalraVex.SYSTEMNOFICATIONTYPE.NEWEVENT);
                 }
 
                 // A note is written for every event type. If EventType matches no case, events
@@ -226,7 +226,7 @@ namespace EvlaVia
         /// <summary>
         /// Adds a new notification for the other user (in case of tasks)
         /// </summary>
-        public void CreateNotification(string RefID, string UID, string strtask, string strEvent, SystemNoficationType NotifyType)
+        public void CreateNotification(string RefID, string UID, string strtask, string strEvent, JalraVex.SYSTEMNOFICATIONTYPE NotifyType)
         {
             try
             {
@@ -246,7 +246,7 @@ namespace EvlaVia
 
                 switch (NotifyType)
                 {
-                    case SystemNoficationType.NewEvent:
+                    case JalraVex.SYSTEMNOFICATIONTYPE.NEWEVENT:
                         EventType = "TASKEVENT";
                         strEventtitle = Resources.Resource.TaskNotify_ChangeEvent + " " + strUserName;
                         // The content joins the event text, a connector word and the task text.
@@ -254,17 +254,17 @@ namespace EvlaVia
                         // title.
                         strEventContent = strEvent + " " + Resources.Resource.TaskNotify_for + " " + strtask;
                         break;
-                    case SystemNoficationType.NewNoteIn:
+                    case JalraVex.SYSTEMNOFICATIONTYPE.NEWNOTEIN:
                         EventType = "NOTEIN";
                         strEventtitle =Resources.Resource.TaskNotify_NewNoteBy + " "+ strUserName;
                         strEventContent =Resources.Resource.TaskNotify_NewNoteAdded+" "+ strtask;
                         break;
-                    case SystemNoficationType.NewNoteOut:
+                    case JalraVex.SYSTEMNOFICATIONTYPE.NEWNOTEOUT:
                         EventType = "NOTEOUT";
                         strEventtitle = Resources.Resource.TaskNotify_NewNoteBy + " " + strUserName;
                         strEventContent = Resources.Resource.TaskNotify_NewNoteAdded + " " + strtask;
                         break;
-                    case SystemNoficationType.NewTaskIn:
+                    case JalraVex.SYSTEMNOFICATIONTYPE.NEWTASKIN:
                         EventType = "TASKIN";
                         strEventtitle = Resources.Resource.TaskNotify_NewTaskFrom + " " + strUserName;
                         strEventContent = strtask;

@@ -971,7 +971,7 @@ namespace EvlaVia
                             clsDocumentTasks.AddSystemTaskEvent(SystemTaskEvent.DueDateChanged, TaskID, "", "", "","", "", ViewState["DtDueDate"].ToString(), DtDueDate.Text, "");
                             if (strMemberID != null)
                             {
-                                clsDocumentTasks.CreateNotification(TaskID, objclsSQLDBOperation.cmdExecuteScalar("SELECT USERID FROM TASKROUTING WHERE TASKID='" + SqlEscape(TaskID) + "'", false).ToString(), strTaskTitle, string.Format(Resources.Resource.TaskEvent_DueDtChangedTOBY, ViewState["DtDueDate"].ToString(), DtDueDate.Text, strUserName), SystemNoficationType.NewEvent);
+                                clsDocumentTasks.CreateNotification(TaskID, objclsSQLDBOperation.cmdExecuteScalar("SELECT USERID FROM TASKROUTING WHERE TASKID='" + SqlEscape(TaskID) + "'", false).ToString(), strTaskTitle, string.Format(Resources.Resource.TaskEvent_DueDtChangedTOBY, ViewState["DtDueDate"].ToString(), DtDueDate.Text, strUserName), JalraVex.SYSTEMNOFICATIONTYPE.NEWEVENT);
                                 clsDocumentTasks.SendTaskEmailAlert(TaskID, strUserId + "," + objclsSQLDBOperation.cmdExecuteScalar("SELECT USERID FROM TASKROUTING WHERE TASKID='" + SqlEscape(TaskID) + "'", false).ToString(), strTaskTitle, TaskType.DueDateChanged, "", "");
                             }
                         }
@@ -1037,7 +1037,7 @@ namespace EvlaVia
                     if (strAddedFileNameArray[cnt].ToString() != "")
                     {
                         clsDocumentTasks.AddSystemTaskEvent(SystemTaskEvent.DocumentAdded, TaskID, "", "", "",strAddedFileNameArray[cnt].ToString(), "D", "", "", "");
-                        clsDocumentTasks.CreateNotification(TaskID, strCreatorId, strTaskTitle, string.Format(Resources.Resource.TaskEvent_AttachDoc, strAddedFileNameArray[cnt].ToString(), strUserName), SystemNoficationType.NewEvent);
+                        clsDocumentTasks.CreateNotification(TaskID, strCreatorId, strTaskTitle, string.Format(Resources.Resource.TaskEvent_AttachDoc, strAddedFileNameArray[cnt].ToString(), strUserName), JalraVex.SYSTEMNOFICATIONTYPE.NEWEVENT);
                         EmailAlertMsgBody = EmailAlertMsgBody + Resources.Resource.TaskEvent_AssDocument + " '" + strAddedFileNameArray[cnt].ToString() + "' " + Resources.Resource.TaskEvent_attached + ", ";
                     }
                 }
@@ -1048,7 +1048,7 @@ namespace EvlaVia
                     if (strAddedFileNameArray[cnt] != "")
                     {
                         clsDocumentTasks.AddSystemTaskEvent(SystemTaskEvent.DocumentDeleted, TaskID, "", "", "", strAddedFileNameArray[cnt],"D", "", "", "");
-                        clsDocumentTasks.CreateNotification(TaskID, strCreatorId, strTaskTitle, string.Format(Resources.Resource.TaskEvent_RemoveDoc, strAddedFileNameArray[cnt], strUserName), SystemNoficationType.NewEvent);
+                        clsDocumentTasks.CreateNotification(TaskID, strCreatorId, strTaskTitle, string.Format(Resources.Resource.TaskEvent_RemoveDoc, strAddedFileNameArray[cnt], strUserName), JalraVex.SYSTEMNOFICATIONTYPE.NEWEVENT);
                         EmailAlertMsgBody = EmailAlertMsgBody + Resources.Resource.TaskEvent_AssDocument + " '" + strAddedFileNameArray[cnt] + "' " + Resources.Resource.TaskEvent_removed + ", ";
                     }
                 }
@@ -1059,7 +1059,7 @@ namespace EvlaVia
                     {
                         clsDocumentTasks.AddSystemTaskEvent(SystemTaskEvent.TitleChanged, TaskID, "", "", "", "","D", "", "", "");
 
-                        clsDocumentTasks.CreateNotification(TaskID, strCreatorId, strTaskTitle, Resources.Resource.TaskEvent_TitleChangedBy + " " + strUserName, SystemNoficationType.NewEvent);
+                        clsDocumentTasks.CreateNotification(TaskID, strCreatorId, strTaskTitle, Resources.Resource.TaskEvent_TitleChangedBy + " " + strUserName, JalraVex.SYSTEMNOFICATIONTYPE.NEWEVENT);
                         EmailAlertMsgBody = EmailAlertMsgBody + Resources.Resource.TaskEvent_TitleChanged + ", ";
                     }
                     if (ChkMarkDone.Checked || ChkMarkDonePersonal.Checked)
@@ -1069,7 +1069,7 @@ namespace EvlaVia
                             clsDocumentTasks.AddSystemTaskEvent(SystemTaskEvent.MarkDone, TaskID, "", "", "","", "D", "", "", "");
                             if (ChkMarkDone.Checked)
                             {
-                                clsDocumentTasks.CreateNotification(TaskID, strCreatorId, strTaskTitle, Resources.Resource.TaskEvent_MarkDoneBy + " " + strUserName, SystemNoficationType.NewEvent);
+                                clsDocumentTasks.CreateNotification(TaskID, strCreatorId, strTaskTitle, Resources.Resource.TaskEvent_MarkDoneBy + " " + strUserName, JalraVex.SYSTEMNOFICATIONTYPE.NEWEVENT);
                                 EmailAlertMsgBody = EmailAlertMsgBody + Resources.Resource.TaskEvent_MarkDone + ", ";
                             }
                         }
@@ -1080,7 +1080,7 @@ namespace EvlaVia
                         clsDocumentTasks.AddSystemTaskEvent(SystemTaskEvent.MarkUndone, TaskID, "", "", "", "","D", "", "", "");
                         if (!ChkMarkDone.Checked)
                         {
-                            clsDocumentTasks.CreateNotification(TaskID, strCreatorId, strTaskTitle, Resources.Resource.TaskEvent_MarkPendingBy + " " + strUserName, SystemNoficationType.NewEvent);
+                            clsDocumentTasks.CreateNotification(TaskID, strCreatorId, strTaskTitle, Resources.Resource.TaskEvent_MarkPendingBy + " " + strUserName, JalraVex.SYSTEMNOFICATIONTYPE.NEWEVENT);
                             EmailAlertMsgBody = EmailAlertMsgBody + Resources.Resource.TaskEvent_MarkPending + ", ";
                         }
                     }
@@ -1091,14 +1091,14 @@ namespace EvlaVia
                         if (Convert.ToString(RBPriority.Value) == "H" && ViewState["Priority"].ToString() == "N")
                         {
                             clsDocumentTasks.AddSystemTaskEvent(SystemTaskEvent.ChangePriority, TaskID, "", "", strPriority, "", "D", "", "", "");
-                            clsDocumentTasks.CreateNotification(TaskID, strCreatorId, strTaskTitle, string.Format(Resources.Resource.TaskEvent_Priority_Normal2High1, strUserName), SystemNoficationType.NewEvent);
+                            clsDocumentTasks.CreateNotification(TaskID, strCreatorId, strTaskTitle, string.Format(Resources.Resource.TaskEvent_Priority_Normal2High1, strUserName), JalraVex.SYSTEMNOFICATIONTYPE.NEWEVENT);
                             EmailAlertMsgBody = EmailAlertMsgBody + Resources.Resource.TaskEvent_Priority_Normal2High2 + ", ";
                         }
                         // Priority Changed from High to Normal
                         else if (Convert.ToString(RBPriority.Value) == "N" && ViewState["Priority"].ToString() == "H")
                         {
                             clsDocumentTasks.AddSystemTaskEvent(SystemTaskEvent.ChangePriority, TaskID, "", "", strPriority, "", "D", "", "", "");
-                            clsDocumentTasks.CreateNotification(TaskID, strCreatorId, strTaskTitle, string.Format(Resources.Resource.TaskEvent_Priority_High2Normal1, strUserName), SystemNoficationType.NewEvent);
+                            clsDocumentTasks.CreateNotification(TaskID, strCreatorId, strTaskTitle, string.Format(Resources.Resource.TaskEvent_Priority_High2Normal1, strUserName), JalraVex.SYSTEMNOFICATIONTYPE.NEWEVENT);
                             EmailAlertMsgBody = EmailAlertMsgBody + Resources.Resource.TaskEvent_Priority_High2Normal2 + ", ";
                         }
                     }
@@ -1126,14 +1126,14 @@ namespace EvlaVia
                     {
                         if (string.IsNullOrEmpty(TxtForwardingNotes.Text.Trim()))
                         {
-                            clsDocumentTasks.CreateNotification(TaskID, strCreatorId, strTaskTitle, strUserName + " " + Resources.Resource.TaskEvent_ForwardedTo + " " + DDLForwardToUsers.SelectedItem.Text + " " + Resources.Resource.TaskEvent_WithoutNote, SystemNoficationType.NewEvent);
+                            clsDocumentTasks.CreateNotification(TaskID, strCreatorId, strTaskTitle, strUserName + " " + Resources.Resource.TaskEvent_ForwardedTo + " " + DDLForwardToUsers.SelectedItem.Text + " " + Resources.Resource.TaskEvent_WithoutNote, JalraVex.SYSTEMNOFICATIONTYPE.NEWEVENT);
                         }
                         else
                         {
-                            clsDocumentTasks.CreateNotification(TaskID, strCreatorId, strTaskTitle, strUserName + " " + Resources.Resource.TaskEvent_ForwardedTo + " " + DDLForwardToUsers.SelectedItem.Text + " " + Resources.Resource.TaskEvent_WithNote + "\n" + TxtForwardingNotes.Text.Trim(), SystemNoficationType.NewEvent);
+                            clsDocumentTasks.CreateNotification(TaskID, strCreatorId, strTaskTitle, strUserName + " " + Resources.Resource.TaskEvent_ForwardedTo + " " + DDLForwardToUsers.SelectedItem.Text + " " + Resources.Resource.TaskEvent_WithNote + "\n" + TxtForwardingNotes.Text.Trim(), JalraVex.SYSTEMNOFICATIONTYPE.NEWEVENT);
                         }
                     }
-                    clsDocumentTasks.CreateNotification(TaskID, DDLForwardToUsers.SelectedValue, strTaskTitle, "", SystemNoficationType.NewTaskIn);
+                    clsDocumentTasks.CreateNotification(TaskID, DDLForwardToUsers.SelectedValue, strTaskTitle, "", JalraVex.SYSTEMNOFICATIONTYPE.NEWTASKIN);
                     clsDocumentTasks.SendTaskEmailAlert(TaskID, strInvolvedUserIds, strTaskTitle, TaskType.TaskForwarded, "", "");
                     clsDocumentTasks.SendTaskEmailAlert(TaskID, DDLForwardToUsers.SelectedValue, strTaskTitle, TaskType.NewForwardedTask, "", "");
                     objclsSQLDBOperation.cmdExecuteNonQuery("UPDATE TASKROUTING SET USERID='" + SqlEscape(DDLForwardToUsers.SelectedValue) + "' WHERE TASKID='" + SqlEscape(TaskID) + "'", null);

@@ -11,6 +11,8 @@ using DBOperation;
 using DevExpress.Web;
 using JalraVex.ProfileIndex;
 using obveFen;
+using obveFen.EmailJobConfig;
+using static obveFen.MainModule;
 using System.Threading;
 using System.Globalization;
 using System.Configuration;

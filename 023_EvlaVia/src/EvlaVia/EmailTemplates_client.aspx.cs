@@ -10,7 +10,6 @@ using System.Web.UI.HtmlControls;
 using DevExpress.XtraCharts;
 using DevExpress.XtraPrinting;
 using DevExpress.Spreadsheet;
-using DevExpress.XtraReports.Web.WebDocumentViewer;
 using DevExpress.XtraReports.UI;
 using System.Linq;
 using DBOperation;

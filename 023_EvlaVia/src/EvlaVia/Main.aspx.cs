@@ -6,7 +6,6 @@ using EvlaVia.Controls;
 using EvlaVia.Classes;
 using System.Security.Principal;
 using DevExpress.Web.Office;
-using DevExpress.XtraReports.Web.WebDocumentViewer;
 
 using DevExpress.Web;
 using DevExpress.Web.ASPxTreeList;

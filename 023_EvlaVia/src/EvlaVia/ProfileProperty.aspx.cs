@@ -12,7 +12,6 @@ using DevExpress.Data;
 using System.Data.SqlClient;
 using DevExpress.Utils;
 using DevExpress.Web.ASPxTreeList;
-using DevExpress.Data.Filtering;
 using System.Net.Mime;
 using System.Net.Mail;
 using System.Drawing.Imaging;

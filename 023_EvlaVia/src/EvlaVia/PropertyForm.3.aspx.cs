@@ -3,7 +3,6 @@ using System.Web.UI;
 using System.Web.UI.HtmlControls;
 using System.Web.Services;
 using DevExpress.Data;
-using DevExpress.Data.Filtering;
 using DevExpress.Web;
 using System.Data;
 using DevExpress.Web.Data;

@@ -1,4 +1,3 @@
-using DevExpress.Pdf.Native;
 using DevExpress.Utils;
 using DevExpress.Web;
 using DevExpress.Web.Data;

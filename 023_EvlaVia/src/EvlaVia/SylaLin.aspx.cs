@@ -13,7 +13,6 @@ using System.Threading;
 using System.Globalization;
 using DevExpress.Web;
 using System.IO;
-using DevExpress.Data.Filtering;
 using System.Data.SqlClient;
 using System.Drawing.Imaging;
 

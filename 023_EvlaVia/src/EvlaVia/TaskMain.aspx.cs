@@ -92,13 +92,13 @@ namespace EvlaVia
                             {
                                 SentToUserId = "N";
                                 objTask.AddSystemTaskEvent(SystemTaskEvent.ChangePriority, str_arr[1], "", "", SentToUserId, "", "D", "", "", "");
-                                objTask.CreateNotification(str_arr[1], Userid, CompID, string.Format(Resources.Resource.TaskEvent_Priority_High2Normal1, clsAppSetting.ApplicationSetting.UserFullName), SystemNoficationType.NewEvent);
+                                objTask.CreateNotification(str_arr[1], Userid, CompID, string.Format(Resources.Resource.TaskEvent_Priority_High2Normal1, clsAppSetting.ApplicationSetting.UserFullName), JalraVex.SYSTEMNOFICATIONTYPE.NEWEVENT);
                             }
                             else if (str_arr[2] == "N")
                             {
                                 SentToUserId = "H";
                                 objTask.AddSystemTaskEvent(SystemTaskEvent.ChangePriority, str_arr[1], "", "", SentToUserId, "", "D", "", "", "");
-                                objTask.CreateNotification(str_arr[1], Userid, CompID, string.Format(Resources.Resource.TaskEvent_Priority_Normal2High1, clsAppSetting.ApplicationSetting.UserFullName), SystemNoficationType.NewEvent);
+                                objTask.CreateNotification(str_arr[1], Userid, CompID, string.Format(Resources.Resource.TaskEvent_Priority_Normal2High1, clsAppSetting.ApplicationSetting.UserFullName), JalraVex.SYSTEMNOFICATIONTYPE.NEWEVENT);
                             }
 
                         }

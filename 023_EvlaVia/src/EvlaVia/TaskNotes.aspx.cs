@@ -69,13 +69,13 @@ namespace EvlaVia
                 {
                     strNotifications = OpClass.cmdExecuteScalar("SELECT OWNERID FROM TASKROUTING WHERE TASKID='" + SafeTaskID + "'", false).ToString();    //Add notification to Task Owner
                     ClsDocumentTasks clsDocumentTasks = new ClsDocumentTasks();
-                    clsDocumentTasks.CreateNotification(TaskID, strNotifications, TaskTitle, "", SystemNoficationType.NewNoteOut);
+                    clsDocumentTasks.CreateNotification(TaskID, strNotifications, TaskTitle, "", JalraVex.SYSTEMNOFICATIONTYPE.NEWNOTEOUT);
                 }
                 else
                 {
                     strNotifications = OpClass.cmdExecuteScalar("SELECT USERID FROM TASKROUTING WHERE TASKID='" + SafeTaskID + "'", false).ToString();    //Add notification to Assigned User
                     ClsDocumentTasks clsDocumentTasks = new ClsDocumentTasks();
-                    clsDocumentTasks.CreateNotification(TaskID, strNotifications, TaskTitle, "", SystemNoficationType.NewNoteIn);
+                    clsDocumentTasks.CreateNotification(TaskID, strNotifications, TaskTitle, "", JalraVex.SYSTEMNOFICATIONTYPE.NEWNOTEIN);
                 }
                 FillTaskNotes(TaskID);
                 TxtNewNotes.Text = "";

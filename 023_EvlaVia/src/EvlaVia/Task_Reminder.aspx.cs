@@ -112,7 +112,7 @@ namespace EvlaVia
                     sQry = (string)(objDB.cmdExecuteScalar("SELECT TASKTITLE FROM TASKROUTING WHERE TASKID='" + SqlEscape(strTaskId) + "'", false));
                     if (hdnMemberid.Value != null)
                     {
-                        CreateNotification(strTaskId, hdnMemberid.Value, sQry, Resources.Resource.TaskEvent_MarkDoneBy + clsAppSetting.ApplicationSetting.UserName, SystemNoficationType.NewEvent);
+                        CreateNotification(strTaskId, hdnMemberid.Value, sQry, Resources.Resource.TaskEvent_MarkDoneBy + clsAppSetting.ApplicationSetting.UserName, JalraVex.SYSTEMNOFICATIONTYPE.NEWEVENT);
                     }
                     _ = SendTaskEmailAlert(strTaskId, (string)(objDB.cmdExecuteScalar($"SELECT OWNERID , USERID FROM TASKROUTING WHERE TASKID='{SqlEscape(strTaskId)}'", false)), sQry, TaskType.ChangeStatus, Resources.Resource.clsTask_Status_Done);
                 }
@@ -128,7 +128,7 @@ namespace EvlaVia
             }
         }
 
-        public void CreateNotification(string RefID, string UID, string strtask, string strEvent, SystemNoficationType NotifyType)
+        public void CreateNotification(string RefID, string UID, string strtask, string strEvent, JalraVex.SYSTEMNOFICATIONTYPE NotifyType)
         {
             try
             {
@@ -145,22 +145,22 @@ namespace EvlaVia
                 arlValues = new ArrayList();
                 switch (NotifyType)
                 {
-                    case SystemNoficationType.NewEvent:
+                    case JalraVex.SYSTEMNOFICATIONTYPE.NEWEVENT:
                         strType = "TASKEVENT";
                         strTitle = $"{Resources.Resource.TaskNotify_ChangeEvent} {clsAppSetting.ApplicationSetting.UserName}";
                         strDesc = $"{strEvent} {Resources.Resource.TaskNotify_for} {strtask}";
                         break;
-                    case SystemNoficationType.NewNoteIn:
+                    case JalraVex.SYSTEMNOFICATIONTYPE.NEWNOTEIN:
                         strType = "NOTEIN";
                         strTitle = $"{Resources.Resource.TaskNotify_NewNoteBy} {clsAppSetting.ApplicationSetting.UserName}";
                         strDesc = $"{Resources.Resource.TaskNotify_NewNoteAdded} {strtask}";
                         break;
-                    case SystemNoficationType.NewNoteOut:
+                    case JalraVex.SYSTEMNOFICATIONTYPE.NEWNOTEOUT:
                         strType = "NOTEOUT";
                         strTitle = $"{Resources.Resource.TaskNotify_NewNoteBy} {clsAppSetting.ApplicationSetting.UserName}";
                         strDesc = $"{Resources.Resource.TaskNotify_NewNoteAdded} {strtask}";
                         break;
-                    case SystemNoficationType.NewTaskIn:
+                    case JalraVex.SYSTEMNOFICATIONTYPE.NEWTASKIN:
                         strType = "TASKIN";
                         strTitle = $"{Resources.Resource.TaskNotify_NewTaskFrom} {clsAppSetting.ApplicationSetting.UserName}";
                         strDesc = strtask;
@@ -376,7 +376,7 @@ namespace EvlaVia
                     {
                         sQry = (string)(objDB.cmdExecuteScalar($"SELECT TASKTITLE FROM TASK WHERE TASKID='{SqlEscape(TaskId)}'", false));
                     }
-                    CreateNotification(TaskId, Userid, sQry, $"{Resources.Resource.TaskEvent_MarkDoneBy} {clsAppSetting.ApplicationSetting.UserName}", SystemNoficationType.NewEvent);
+                    CreateNotification(TaskId, Userid, sQry, $"{Resources.Resource.TaskEvent_MarkDoneBy} {clsAppSetting.ApplicationSetting.UserName}", JalraVex.SYSTEMNOFICATIONTYPE.NEWEVENT);
                 }
                 arlNames.Clear();
                 arlNames.Add("TASKID");

@@ -99,13 +99,13 @@ namespace EvlaVia
                 {
                     strEvent = "N";
                     objTasks.AddSystemTaskEvent(SystemTaskEvent.ChangePriority, strTaskData[0], "", "", strEvent, "", "D");
-                    objTasks.CreateNotification(strTaskData[0], strAssigneeEmail, strAssigneesEmail, String.Format(Resource.TaskEvent_Priority_High2Normal1, clsAppSetting.ApplicationSetting.UserFullName), SystemNoficationType.NewEvent);
+                    objTasks.CreateNotification(strTaskData[0], strAssigneeEmail, strAssigneesEmail, String.Format(Resource.TaskEvent_Priority_High2Normal1, clsAppSetting.ApplicationSetting.UserFullName), JalraVex.SYSTEMNOFICATIONTYPE.NEWEVENT);
                 }
                 else if (strTaskData[1] == "N")
                 {
                     strEvent = "H";
                     objTasks.AddSystemTaskEvent(SystemTaskEvent.ChangePriority, strTaskData[0], "", "", strEvent, "", "D");
-                    objTasks.CreateNotification(strTaskData[0], strAssigneeEmail, strAssigneesEmail, String.Format(Resource.TaskEvent_Priority_Normal2High1, clsAppSetting.ApplicationSetting.UserFullName), SystemNoficationType.NewEvent);
+                    objTasks.CreateNotification(strTaskData[0], strAssigneeEmail, strAssigneesEmail, String.Format(Resource.TaskEvent_Priority_Normal2High1, clsAppSetting.ApplicationSetting.UserFullName), JalraVex.SYSTEMNOFICATIONTYPE.NEWEVENT);
 
                 }
             }

@@ -12,7 +12,6 @@ using System.Xml.XPath;
 using System.Xml.Xsl;
 using JalraVex;
 using JalraVex.MelranexWorkflow;
-using JalraVex.MelranexDashboard;
 using System.Data.SqlClient;
 using DevExpress.Web;
 using DevExpress.Data;

@@ -10,7 +10,6 @@ using System.Web.UI.HtmlControls;
 using System.Web.SessionState;
 using System.Data.SqlClient;
 using DevExpress.Data;
-using DevExpress.Data.Filtering;
 using DevExpress.Web;
 using System.Configuration;
 

@@ -10,7 +10,7 @@ using System.Web.UI.WebControls;
 using System.Web.UI.WebControls.WebParts;
 using System.Xml.Linq;
 using System.Collections.Generic;
-using DevExpress.Web; using DevExpress.Web.Internal;
+using DevExpress.Web;
 
 
 using System.Web.SessionState;

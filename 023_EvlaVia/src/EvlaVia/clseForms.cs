@@ -2260,7 +2260,7 @@ namespace EvlaVia
                     String[] toUsers = DVUsers.ToString().Split(',').ToArray();
                     for (int i = 0; i < toUsers.Length; i++)
                     {
-                        CreateNotification("", toUsers[i].ToString(), Resources.Resource.eFormTasks, "", SystemNoficationType.NewEForm);
+                        CreateNotification("", toUsers[i].ToString(), Resources.Resource.eFormTasks, "", JalraVex.SYSTEMNOFICATIONTYPE.NEWEFORM);
                     }
                 }
             }
@@ -3032,7 +3032,7 @@ namespace EvlaVia
 
         }
 
-        public void CreateNotification(string RefID, string UID, string strtask, string strEvent, SystemNoficationType NotifyType)
+        public void CreateNotification(string RefID, string UID, string strtask, string strEvent, JalraVex.SYSTEMNOFICATIONTYPE NotifyType)
         {
             try
             {
@@ -3063,27 +3063,27 @@ namespace EvlaVia
 
                 switch (NotifyType)
                 {
-                    case SystemNoficationType.NewEvent:
+                    case JalraVex.SYSTEMNOFICATIONTYPE.NEWEVENT:
                         eventype = "TASKEVENT";
                         eventtitle = Resources.Resource.TaskNotify_ChangeEvent + " " + UName;
                         eventcontent = strEvent + " " + Resources.Resource.TaskNotify_for + " " + strtask;
                         break;
-                    case SystemNoficationType.NewNoteIn:
+                    case JalraVex.SYSTEMNOFICATIONTYPE.NEWNOTEIN:
                         eventype = "NOTEIN";
                         eventtitle = Resources.Resource.TaskNotify_NewNoteBy + " " + UName;
                         eventcontent = Resources.Resource.TaskNotify_NewNoteAdded + " " + strtask;
                         break;
-                    case SystemNoficationType.NewNoteOut:
+                    case JalraVex.SYSTEMNOFICATIONTYPE.NEWNOTEOUT:
                         eventype = "NOTEOUT";
                         eventtitle = Resources.Resource.TaskNotify_NewNoteBy + " " + UName;
                         eventcontent = Resources.Resource.TaskNotify_NewNoteAdded + " " + strtask;
                         break;
-                    case SystemNoficationType.NewTaskIn:
+                    case JalraVex.SYSTEMNOFICATIONTYPE.NEWTASKIN:
                         eventype = "TASKIN";
                         eventtitle = Resources.Resource.TaskNotify_NewTaskFrom + " " + UName;
                         eventcontent = strtask;
                         break;
-                    case SystemNoficationType.NewEForm:
+                    case JalraVex.SYSTEMNOFICATIONTYPE.NEWEFORM:
                         eventype = "EFORMS";
                         eventtitle = Resources.Resource.eFormNotification;
                         eventcontent = string.Format(Resources.Resource.eFormSubmision,FormName, UName);

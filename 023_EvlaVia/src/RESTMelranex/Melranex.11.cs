@@ -27,7 +27,6 @@ using System.Management;
 
 using System.Data.OleDb;
 using System.Xml.Serialization;
-using DevExpress.Data.Filtering;
 using System.Web.ApplicationServices;
 using System.Web.UI;
 using ListItem = System.Collections.Generic.List<string>;

@@ -13,7 +13,6 @@ namespace RESTMelranex
     /// </summary>
     public partial class Melranex : IAuthentication, IUserDetail, IFileDetail, IProfile, IFolderDetail, IFillFolderFile, ISearch, IImport, IDownload, IDelete, IFillWorkFlow, IProfile_extended, IProfile_mappings
     {
-        ArrayList arrResponse;
         public SearchMembers SearchByText(string TokenID, string Text, string LookIn = "", string SearchFor = "", string SearchPhrase = "")
         {
             string strFolderSearchQuery;

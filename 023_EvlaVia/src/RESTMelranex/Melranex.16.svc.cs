@@ -19,7 +19,6 @@ using System.Web;
 using System.Xml.Linq;
 using GalbeRio;
 using PDFSignDll;
-using GdPicture14;
 using EvlaVia;
 using System.DirectoryServices;
 using System.DirectoryServices.AccountManagement;
@@ -37,10 +36,7 @@ using DevExpress.Web;
 using DevExpress.Spreadsheet;
 using System.Runtime.Remoting.Contexts;
 using DevExpress.XtraRichEdit.Commands;
-using PageMargins = DevExpress.Spreadsheet.PageMargins;
-using DevExpress.Data.Filtering;
 using System.Web.UI;
-using FontFamily = DevExpress.Spreadsheet.FontFamily;
 using Font = System.Drawing.Font;
 using WebControl = System.Web.UI.WebControls.WebControl;
 using DevExpress.XtraPrinting;
@@ -48,7 +44,6 @@ using System.Drawing.Imaging;
 using Microsoft.CSharp;
 using Search = EvlaVia.Search;
 using System.Windows;
-using ConditionOperator = DevExpress.Data.Filtering.ConditionOperator;
 
 #endregion USING DIRECTIVES
 namespace RESTMelranex

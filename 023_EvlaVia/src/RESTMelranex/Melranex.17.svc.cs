@@ -14,7 +14,7 @@ using System.Web;
 
 using ICSharpCode.SharpZipLib.Core;
 using ICSharpCode.SharpZipLib.Zip;
-using MelranexWorkflow;
+using JalraVex.MelranexWorkflow;
 using JalraVex;
 
 using System.ServiceModel;

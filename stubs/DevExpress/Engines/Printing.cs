@@ -89,6 +89,7 @@ namespace DevExpress.XtraPrinting
         public Margins Margins { get; set; } = new Margins(100, 100, 100, 100);
         public object PageHeaderFooter { get; set; } = new PageHeaderFooter();
         internal virtual IEnumerable<string> Content() { return Enumerable.Empty<string>(); }
+        protected virtual void CreateDetail(BrickGraphics graph) { }
         public void CreateDocument()
         {
             PrintingSystem.Lines.Clear();

@@ -7,7 +7,6 @@ namespace EvlaVia.eForms
     using System.Web;
     using System.Web.UI;
     using System.Drawing;
-    using JalraVex.eForm;
     using DBOperation = DBOperation.clsSQLDBOperation;
     using DevExpress.Web;
     using DevExpress.XtraPrinting.BarCode;

@@ -1,0 +1,7 @@
+namespace EvlaVia
+{
+    public static partial class Common
+    {
+        public enum ConvertPDFModule { WorkflowListing }
+    }
+}
