@@ -32,7 +32,7 @@ namespace EvlaVia
             {
                 if (!IsPostBack)
                 {
-                    Common.Common.CheckUserLogin(false);
+                    Common.CheckUserLogin(false);
                 }
                 FFID = Request["FID"].Trim();
                 Session["PROPERTYFORMFFID"] = Request["FID"].Trim();
@@ -147,7 +147,7 @@ namespace EvlaVia
                             strVersionOwner = DS_tmp.Tables["General"].Rows[0]["VERSIONOWNER"].ToString();
                         }
                         pageControlProperty.ActiveTabPage = pageControlProperty.TabPages.FindByName("General"); //Very Important : Otherwise Alerts Tab Throws a Error of collection was modified;
-                        if (!(Common.Common.FileFolderRight(Request["FID"].Trim(), Common.Common.RIGHT.CREATEVERSION)))
+                        if (!(Common.FileFolderRight(Request["FID"].Trim(), RIGHT.CREATEVERSION)))
                         {
                             lkupSection.ClientEnabled = false;
                             txtName.ClientEnabled = false;
@@ -195,7 +195,7 @@ namespace EvlaVia
                             rdProfile2.ClientEnabled = false;
                             rdProfile2.Checked = false;
                         }
-                        if (!(Common.Common.FileFolderRight(FFID, Common.Common.RIGHT.SETAVAILABLEPROFILE)))
+                        if (!(Common.FileFolderRight(FFID, RIGHT.SETAVAILABLEPROFILE)))
                         {
                             rdProfile0.ClientEnabled = false;
                             rdProfile1.ClientEnabled = false;
@@ -230,7 +230,7 @@ namespace EvlaVia
                             chkIndex.ClientVisible = true;
                             rgdIndex.ClientVisible = true;
                         }
-                        if (!(Common.Common.FileFolderRight(FFID, Common.Common.RIGHT.CREATEVERSION)))
+                        if (!(Common.FileFolderRight(FFID, RIGHT.CREATEVERSION)))
                         {
                             cmbProfile.Enabled = false;
                             GrdProfileProps.Enabled = false;
@@ -239,7 +239,7 @@ namespace EvlaVia
                         {
                             if (FFID.StartsWith("FD"))
                             {
-                                if (Common.Common.IsAutoFillingApplied(FFID))
+                                if (Common.IsAutoFillingApplied(FFID))
                                 {
                                     cmbProfile.Enabled = false;
                                     GrdProfileProps.Enabled = false;
@@ -263,7 +263,7 @@ namespace EvlaVia
                         DataTable dt1 = new DataTable();
                         DataTable dt2 = new DataTable();
 
-                        objClsDBOperation = new DBOperation.clsSQLDBOperation(Common.Common.GetConnStr());
+                        objClsDBOperation = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                         objClsDBOperation.OpenConnection();
                         if (FFID.StartsWith("FD"))
                         {
@@ -315,7 +315,7 @@ namespace EvlaVia
                             rdSecurity2.ClientEnabled = false;
                             rdSecurity2.Checked = false;
                         }
-                        if (!(Common.Common.FileFolderRight(Request["FID"].Trim(), Common.Common.RIGHT.CHANGESECURITY)))
+                        if (!(Common.FileFolderRight(Request["FID"].Trim(), RIGHT.CHANGESECURITY)))
                         {
                             rdSecurity0.ClientEnabled = false;
                             rdSecurity1.ClientEnabled = false;
@@ -326,7 +326,7 @@ namespace EvlaVia
                             btnRemoveSecurity.ClientEnabled = false;
                             chkSecurity.ClientEnabled = false;
                         }
-                        if (!(Common.Common.FileFolderRight(Request["FID"].Trim(), Common.Common.RIGHT.CHANGEOWNER)))//For changing ownership for folders
+                        if (!(Common.FileFolderRight(Request["FID"].Trim(), RIGHT.CHANGEOWNER)))//For changing ownership for folders
                         {
                             hlOwnerChange.ClientEnabled = false;
                             hlOwnership.ClientEnabled = false;
@@ -847,7 +847,7 @@ namespace EvlaVia
 
                         if (tableDef != null)
                         {
-                            if (!Common.Common.IsAutoFillingApplied(tableDef.Rows[0]["PROFILEID"].ToString()))
+                            if (!Common.IsAutoFillingApplied(tableDef.Rows[0]["PROFILEID"].ToString()))
                             {
                                 string strValidationResult = objProfile.ValidateFileFolderProfilePropertiesValues(tableDef);
                                 if (strValidationResult != "")
@@ -1014,7 +1014,7 @@ namespace EvlaVia
                         ArrayList alchngval = new ArrayList();
 
 
-                        using (DBOperation.clsSQLDBOperation objClsDBOperation = new DBOperation.clsSQLDBOperation(Common.Common.GetConnStr()))
+                        using (DBOperation.clsSQLDBOperation objClsDBOperation = new DBOperation.clsSQLDBOperation(Common.GetConnStr()))
                         {
                             string strarg = Request[postEventArgumentID].ToString();
                             string[] str = strarg.Replace("DEPEN", "").Split(new char[] { '♠' });
@@ -1081,7 +1081,7 @@ namespace EvlaVia
                     }
                     else if (Request[postEventArgumentID].Contains("confirmdelete##"))
                     {
-                        DBOperation.clsSQLDBOperation objclsDbOperation = new DBOperation.clsSQLDBOperation(Common.Common.GetConnStr());
+                        DBOperation.clsSQLDBOperation objclsDbOperation = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                         ASPxPopupControl popupSecurityTemplate = this.Page.FindControl("popUpDeleteToken") as ASPxPopupControl;
                         ASPxCheckBox chkEditDeleteAll = popupSecurityTemplate.FindControl("chkEditDelete") as ASPxCheckBox;
                         ASPxPageControl propertyPageControl = this.Page.FindControl("pageControlProperty") as ASPxPageControl;
@@ -1128,7 +1128,7 @@ namespace EvlaVia
             }
             catch (Exception ex)
             {
-                Common.Common.Error_Display(ex);
+                Common.Error_Display(ex);
             }
             finally
             {

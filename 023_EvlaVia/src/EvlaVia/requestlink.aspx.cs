@@ -1001,7 +1001,7 @@ namespace EvlaVia
                         int? numberOfPages = 0;
                         if (Common.CanOpenbyGDPictureViewer(System.IO.Path.GetExtension(System.IO.Path.GetFileName(dtFile.Rows[i]["FILENAME"].ToString()))))
                         {
-                            byte[] reduced = Common.CreateThumbnailNew(dtFile.Rows[i]["FILEPATH"].ToString(), 120, 160, out numberOfPages, 1);
+                            byte[] reduced = Common.CreateThumbnailNew(dtFile.Rows[i]["FILEPATH"].ToString(), 120, 160, ref numberOfPages, 1);
                             if (reduced != null)
                             {
                                 fieldValues.Add(reduced);

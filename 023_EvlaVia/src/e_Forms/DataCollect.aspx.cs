@@ -638,7 +638,7 @@ namespace e_Forms
                     ParamsNames.Add("PGCOUNT");
                     if (Common.CanOpenbyGDPictureViewer(Path.GetExtension(files[i].ToString())))
                     {
-                        Common.CreateThumbnailNew(ms, 170, 220, out thumCount,1);
+                        Common.CreateThumbnailNew(ms, 170, 220, ref thumCount,1);
                         ms.Close(); ms.Dispose();
                     }
                     if (thumCount.HasValue)
