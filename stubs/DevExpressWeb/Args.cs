@@ -53,7 +53,6 @@ namespace DevExpress.Web
     public class ASPxGridViewExportRenderingEventArgs : EventArgs { public GridViewDataColumn Column { get; set; } public object Value { get; set; } public string Text { get; set; } public GridViewRowType RowType { get; set; } public int VisibleIndex { get; set; } }
     public class ASPxGridViewCustomButtonCallbackEventArgs : EventArgs { public string ButtonID { get; set; } public int VisibleIndex { get; set; } }
     public class ASPxGridViewColumnDataEventArgs : EventArgs { public GridViewColumn Column { get; set; } public int ListSourceRowIndex { get; set; } public object Value { get; set; } public bool IsGetData { get; set; } }
-    public class ASPxEdit : WebControl { public object Value { get; set; } }
 }
 
 namespace DevExpress.Web.Data

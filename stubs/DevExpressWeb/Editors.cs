@@ -1,590 +1,534 @@
-// Stand-in for DevExpress's ASP.NET editors over System.Web's own controls (they render and post back as those do).
-// Each one carries the client name, client visibility, JS properties and client events of the DevExpress control.
+// Stand-in for DevExpress's ASP.NET editors: each renders the HTML form element of its System.Web counterpart
+// (input, textarea, select, checkbox) and loads its posted value back on post-back, so pages render and post back.
 using System;
 using System.Collections;
 using System.Collections.Generic;
+using System.Collections.Specialized;
+using System.ComponentModel;
+using System.Data;
+using System.Globalization;
+using System.Linq;
+using System.Web;
 using System.Web.UI;
 using System.Web.UI.WebControls;
 
 namespace DevExpress.Web
 {
-    public class ASPxLabel : Label
+    public enum DropDownStyle { DropDown, DropDownList }
+    public enum EditFormat { Date, DateTime, Time, Custom }
+    public enum SpinEditNumberType { Float, Integer }
+    public enum ListEditSelectionMode { Single, Multiple, CheckColumn }
+    public enum ErrorDisplayMode { ImageWithTooltip, ImageWithText, Text, None }
+    public enum CheckState { Checked, Unchecked, Indeterminate }
+
+    public class RequiredFieldSettings { public bool IsRequired { get; set; } public string ErrorText { get; set; } }
+    public class ValidationSettings
     {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
+        public RequiredFieldSettings RequiredField { get; } = new RequiredFieldSettings();
+        public string ValidationGroup { get; set; }
+        public string ErrorText { get; set; }
+        public bool EnableCustomValidation { get; set; }
+        public ErrorDisplayMode ErrorDisplayMode { get; set; }
+        public string[] AllowedFileExtensions { get; set; } = new string[0];
+        public long MaxFileSize { get; set; }
+    }
+    public class MaskSettings { public string Mask { get; set; } public bool IncludeLiterals { get; set; } public string ErrorText { get; set; } }
+    public class CalendarProperties { public bool ShowClearButton { get; set; } = true; public bool ShowTodayButton { get; set; } = true; }
+
+    /// <summary>Base of the editors and static editors: a value, read-only and caption.</summary>
+    public class ASPxEditBase : ASPxWebControl
+    {
+        public ASPxEditBase() : base(HtmlTextWriterTag.Span) { }
+        public ASPxEditBase(HtmlTextWriterTag tag) : base(tag) { }
+        public virtual object Value { get { return ViewState["v"]; } set { ViewState["v"] = value; } }
+        public bool ReadOnly { get; set; }
+        public string Caption { get; set; }
+        public bool EncodeHtml { get; set; } = true;
+    }
+
+    /// <summary>An editor whose value posts back under its UniqueID.</summary>
+    public class ASPxEdit : ASPxEditBase, IPostBackDataHandler
+    {
+        public ASPxEdit() : base(HtmlTextWriterTag.Input) { }
+        public ASPxEdit(HtmlTextWriterTag tag) : base(tag) { }
+        public ValidationSettings ValidationSettings { get; } = new ValidationSettings();
+        public bool IsValid { get; set; } = true;
+        public string NullText { get; set; }
+        public bool AutoPostBack { get; set; }
+        public event EventHandler ValueChanged;
+
+        protected override void OnPreRender(EventArgs e) { base.OnPreRender(e); if (Page != null) Page.RegisterRequiresPostBack(this); }
+
+        /// <summary>The posted text turned into the editor's value.</summary>
+        protected virtual void SetPostedText(string text) { Value = string.IsNullOrEmpty(text) ? null : text; }
+        public virtual bool LoadPostData(string postDataKey, NameValueCollection postCollection)
+        {
+            if (ReadOnly || !Enabled) return false;
+            string before = Convert.ToString(Value);
+            SetPostedText(postCollection[postDataKey]);
+            return before != Convert.ToString(Value);
+        }
+        public void RaisePostDataChangedEvent() { ValueChanged?.Invoke(this, EventArgs.Empty); }
+
+        public static void ClearEditorsInContainer(Control container)
+        {
+            foreach (Control c in container.Controls)
+            {
+                if (c is ASPxEdit e) e.Value = null;
+                ClearEditorsInContainer(c);
+            }
+        }
         protected override void AddAttributesToRender(HtmlTextWriter writer)
         {
+            writer.AddAttribute(HtmlTextWriterAttribute.Name, UniqueID);
+            if (ReadOnly) writer.AddAttribute(HtmlTextWriterAttribute.ReadOnly, "readonly");
+            if (!string.IsNullOrEmpty(NullText)) writer.AddAttribute("placeholder", NullText);
+            if (AutoPostBack && Page != null) writer.AddAttribute(HtmlTextWriterAttribute.Onchange, Page.ClientScript.GetPostBackEventReference(this, ""));
             base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
         }
     }
 
-    public class ASPxHyperLink : HyperLink
+    public class ASPxTextEdit : ASPxEdit
     {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
+        public ASPxTextEdit() { }
+        public ASPxTextEdit(HtmlTextWriterTag tag) : base(tag) { }
+        public virtual string Text { get { return FormatValue(); } set { Value = string.IsNullOrEmpty(value) ? null : value; } }
+        public string DisplayFormatString { get; set; }
+        public int MaxLength { get; set; }
+        protected virtual string FormatValue()
         {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
+            object v = Value;
+            if (v == null) return "";
+            return string.IsNullOrEmpty(DisplayFormatString) ? Convert.ToString(v) : string.Format(DisplayFormatString.Contains("{") ? DisplayFormatString : "{0:" + DisplayFormatString + "}", v);
         }
     }
 
-    public class ASPxImage : System.Web.UI.WebControls.Image
+    public class ASPxTextBoxBase : ASPxTextEdit
     {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
+        public MaskSettings MaskSettings { get; } = new MaskSettings();
+        public bool Password { get; set; }
         protected override void AddAttributesToRender(HtmlTextWriter writer)
         {
+            writer.AddAttribute(HtmlTextWriterAttribute.Type, Password ? "password" : "text");
+            if (!Password) writer.AddAttribute(HtmlTextWriterAttribute.Value, Text);
+            if (MaxLength > 0) writer.AddAttribute(HtmlTextWriterAttribute.Maxlength, MaxLength.ToString());
             base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
+        }
+    }
+    public class ASPxTextBox : ASPxTextBoxBase { }
+
+    public class EditButton { public string Text { get; set; } public bool Visible { get; set; } = true; }
+    public class ASPxButtonEditBase : ASPxTextBoxBase { public List<EditButton> Buttons { get; } = new List<EditButton>(); }
+    public class ASPxButtonEdit : ASPxButtonEditBase { }
+
+    public class ASPxMemo : ASPxTextEdit
+    {
+        public ASPxMemo() : base(HtmlTextWriterTag.Textarea) { }
+        public int Rows { get; set; }
+        public int Columns { get; set; }
+        protected override void AddAttributesToRender(HtmlTextWriter writer)
+        {
+            if (Rows > 0) writer.AddAttribute(HtmlTextWriterAttribute.Rows, Rows.ToString());
+            if (Columns > 0) writer.AddAttribute(HtmlTextWriterAttribute.Cols, Columns.ToString());
+            base.AddAttributesToRender(writer);
+        }
+        protected override void RenderContents(HtmlTextWriter writer) { writer.WriteEncodedText(Text); }
+    }
+
+    public class ASPxSpinEdit : ASPxButtonEditBase
+    {
+        public SpinEditNumberType NumberType { get; set; }
+        public decimal MinValue { get; set; }
+        public decimal MaxValue { get; set; }
+        public decimal Number { get { return Value == null ? 0 : Convert.ToDecimal(Value, CultureInfo.InvariantCulture); } set { Value = value; } }
+        protected override void SetPostedText(string text)
+        {
+            decimal d;
+            Value = decimal.TryParse(text, NumberStyles.Any, CultureInfo.InvariantCulture, out d) ? (object)d : null;
         }
     }
 
-    public class ASPxBinaryImage : System.Web.UI.WebControls.Image
+    public class ASPxDateEdit : ASPxButtonEditBase
     {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
+        public DateTime MinDate { get; set; } = DateTime.MinValue;
+        public DateTime MaxDate { get; set; } = DateTime.MaxValue;
+        public EditFormat EditFormat { get; set; }
+        public string EditFormatString { get; set; }
+        public bool UseMaskBehavior { get; set; }
+        public CalendarProperties CalendarProperties { get; } = new CalendarProperties();
+        public DateTime Date { get { return Value is DateTime d ? d : DateTime.MinValue; } set { Value = value == DateTime.MinValue ? (object)null : value; } }
+        protected override string FormatValue()
         {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
+            if (!(Value is DateTime d)) return Convert.ToString(Value);
+            return d.ToString(string.IsNullOrEmpty(EditFormatString) ? (EditFormat == EditFormat.DateTime ? "yyyy-MM-dd HH:mm" : EditFormat == EditFormat.Time ? "HH:mm" : "yyyy-MM-dd") : EditFormatString, CultureInfo.InvariantCulture);
+        }
+        protected override void SetPostedText(string text)
+        {
+            DateTime d;
+            Value = DateTime.TryParse(text, CultureInfo.InvariantCulture, DateTimeStyles.None, out d) || DateTime.TryParse(text, out d) ? (object)d : null;
+        }
+    }
+    public class ASPxTimeEdit : ASPxDateEdit
+    {
+        public ASPxTimeEdit() { EditFormat = EditFormat.Time; }
+        public DateTime DateTime { get { return Date; } set { Date = value; } }
+    }
+
+    /// <summary>An item of a list editor (text, value, image).</summary>
+    public class ListEditItem
+    {
+        public ListEditItem() { }
+        public ListEditItem(string text) { Text = text; Value = text; }
+        public ListEditItem(string text, object value) { Text = text; Value = value; }
+        public ListEditItem(string text, object value, string imageUrl) : this(text, value) { ImageUrl = imageUrl; }
+        public string Text { get; set; }
+        public object Value { get; set; }
+        public string ImageUrl { get; set; }
+        public bool Selected { get; set; }
+        public int Index { get; internal set; }
+        public object DataItem { get; set; }
+        public object GetFieldValue(string field)
+        {
+            if (DataItem is DataRowView rv) return rv.Row.Table.Columns.Contains(field) ? rv[field] : null;
+            if (DataItem is DataRow r) return r.Table.Columns.Contains(field) ? r[field] : null;
+            return null;
         }
     }
 
-    public class ASPxButton : Button
+    public class ListEditItemCollection : Collection<ListEditItem>
     {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
+        public ListEditItem Add(string text) { var i = new ListEditItem(text); Add(i); return i; }
+        public ListEditItem Add(string text, object value) { var i = new ListEditItem(text, value); Add(i); return i; }
+        public ListEditItem Add(string text, object value, string imageUrl) { var i = new ListEditItem(text, value, imageUrl); Add(i); return i; }
+        public ListEditItem FindByValue(object value) { return this.FirstOrDefault(i => Convert.ToString(i.Value) == Convert.ToString(value)); }
+        public ListEditItem FindByText(string text) { return this.FirstOrDefault(i => i.Text == text); }
+        public int IndexOfValue(object value) { var i = FindByValue(value); return i == null ? -1 : IndexOf(i); }
+        public int IndexOfText(string text) { var i = FindByText(text); return i == null ? -1 : IndexOf(i); }
+        protected override void InsertItem(int index, ListEditItem item) { base.InsertItem(index, item); for (int k = 0; k < Count; k++) this[k].Index = k; }
+        protected override void RemoveItem(int index) { base.RemoveItem(index); for (int k = 0; k < Count; k++) this[k].Index = k; }
+    }
+
+    public class ListBoxColumn { public ListBoxColumn() { } public ListBoxColumn(string fieldName) { FieldName = fieldName; } public ListBoxColumn(string fieldName, string caption) : this(fieldName) { Caption = caption; } public string FieldName { get; set; } public string Caption { get; set; } public Unit Width { get; set; } public bool Visible { get; set; } = true; }
+
+    /// <summary>Base of the list editors: items (given, or made from a bound DataSource by TextField/ValueField).</summary>
+    public class ASPxListEdit : ASPxEdit
+    {
+        public ASPxListEdit() : base(HtmlTextWriterTag.Select) { }
+        public ListEditItemCollection Items { get; } = new ListEditItemCollection();
+        public Collection<ListBoxColumn> Columns { get; } = new Collection<ListBoxColumn>();
+        public object DataSource { get; set; }
+        public string DataSourceID { get; set; }
+        public string TextField { get; set; }
+        public string ValueField { get; set; }
+        public string ImageUrlField { get; set; }
+        public Type ValueType { get; set; }
+        public event EventHandler SelectedIndexChanged;
+
+        public override void DataBind()
         {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
+            OnDataBinding(EventArgs.Empty);
+            IEnumerable src = DataSource is DataTable dt ? dt.DefaultView : DataSource is DataSet ds && ds.Tables.Count > 0 ? ds.Tables[0].DefaultView : DataSource as IEnumerable;
+            if (src == null) return;
+            Items.Clear();
+            foreach (object row in src)
+            {
+                object text = Field(row, TextField ?? (Columns.Count > 0 ? Columns[0].FieldName : null)), value = Field(row, ValueField);
+                Items.Add(new ListEditItem(Convert.ToString(text), value ?? text) { DataItem = row, ImageUrl = Convert.ToString(Field(row, ImageUrlField)) });
+            }
+        }
+        static object Field(object row, string name)
+        {
+            if (row == null || string.IsNullOrEmpty(name)) return null;
+            if (row is DataRowView rv) return rv.Row.Table.Columns.Contains(name) ? rv[name] : null;
+            var p = TypeDescriptor.GetProperties(row)[name];
+            return p == null ? (row is string || row.GetType().IsPrimitive ? row : null) : p.GetValue(row);
+        }
+
+        public virtual int SelectedIndex
+        {
+            get { return Value == null ? -1 : Items.IndexOfValue(Value); }
+            set { Value = value >= 0 && value < Items.Count ? Items[value].Value : null; }
+        }
+        public ListEditItem SelectedItem
+        {
+            get { int i = SelectedIndex; return i < 0 ? null : Items[i]; }
+            set { Value = value?.Value; }
+        }
+        public override object Value
+        {
+            get { return base.Value; }
+            set { base.Value = value is string s && ValueType != null && ValueType != typeof(string) && s.Length > 0 ? Convert.ChangeType(s, ValueType, CultureInfo.InvariantCulture) : value; }
+        }
+        public string Text { get { var i = SelectedItem; return i == null ? Convert.ToString(Value) : i.Text; } set { var i = Items.FindByText(value); Value = i == null ? value : i.Value; } }
+
+        protected override void SetPostedText(string text)
+        {
+            var i = Items.FindByValue(text);
+            Value = i != null ? i.Value : string.IsNullOrEmpty(text) ? null : text;
+        }
+        public override bool LoadPostData(string postDataKey, NameValueCollection postCollection)
+        {
+            bool changed = base.LoadPostData(postDataKey, postCollection);
+            if (changed) SelectedIndexChanged?.Invoke(this, EventArgs.Empty);
+            return changed;
+        }
+        protected override void RenderContents(HtmlTextWriter writer)
+        {
+            foreach (var i in Items)
+            {
+                writer.AddAttribute(HtmlTextWriterAttribute.Value, Convert.ToString(i.Value));
+                if (Convert.ToString(i.Value) == Convert.ToString(Value)) writer.AddAttribute(HtmlTextWriterAttribute.Selected, "selected");
+                writer.RenderBeginTag(HtmlTextWriterTag.Option);
+                writer.WriteEncodedText(i.Text ?? "");
+                writer.RenderEndTag();
+            }
         }
     }
 
-    public class ASPxTextBox : TextBox
+    public class ASPxComboBox : ASPxListEdit
     {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-        public object Value { get { return string.IsNullOrEmpty(Text) ? null : Text; } set { Text = value == null ? "" : Convert.ToString(value); } }
-        public bool Password { get { return TextMode == TextBoxMode.Password; } set { TextMode = value ? TextBoxMode.Password : TextBoxMode.SingleLine; } }
+        public DropDownStyle DropDownStyle { get; set; } = DropDownStyle.DropDownList;
+        public bool ShowImageInEditBox { get; set; }
+        public bool EnableClientSideAPI { get; set; }
+        public event CallbackEventHandlerBase Callback;
+        protected override void OnPreRender(EventArgs e) { base.OnPreRender(e); }
+        internal void RaiseCallback(string parameter) { Callback?.Invoke(this, new CallbackEventArgsBase(parameter)); }
     }
 
-    public class ASPxMemo : TextBox
+    public class ASPxListBox : ASPxListEdit
     {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
+        public ListEditSelectionMode SelectionMode { get; set; }
+        public List<ListEditItem> SelectedItems { get { return Items.Where(i => i.Selected || Convert.ToString(i.Value) == Convert.ToString(Value)).ToList(); } }
+        public List<object> SelectedValues { get { return SelectedItems.Select(i => i.Value).ToList(); } }
+        public void UnselectAll() { foreach (var i in Items) i.Selected = false; Value = null; }
+        public override bool LoadPostData(string postDataKey, NameValueCollection postCollection)
         {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
+            var posted = postCollection.GetValues(postDataKey) ?? new string[0];
+            foreach (var i in Items) i.Selected = posted.Contains(Convert.ToString(i.Value));
+            return base.LoadPostData(postDataKey, postCollection);
         }
-        public ASPxMemo() { TextMode = TextBoxMode.MultiLine; }
-        public object Value { get { return string.IsNullOrEmpty(Text) ? null : Text; } set { Text = value == null ? "" : Convert.ToString(value); } }
-    }
-
-    public class ASPxCheckBox : CheckBox
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
         protected override void AddAttributesToRender(HtmlTextWriter writer)
         {
+            writer.AddAttribute(HtmlTextWriterAttribute.Size, "6");
+            if (SelectionMode != ListEditSelectionMode.Single) writer.AddAttribute(HtmlTextWriterAttribute.Multiple, "multiple");
             base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-        public object Value { get { return Checked; } set { Checked = value is bool b ? b : Convert.ToString(value) == "1" || string.Equals(Convert.ToString(value), "true", StringComparison.OrdinalIgnoreCase); } }
-    }
-
-    public class ASPxRadioButton : RadioButton
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
         }
     }
 
-    public class ASPxSpinEdit : TextBox
+    /// <summary>Radio and check lists: one input per item.</summary>
+    public class ASPxCheckListBase : ASPxListEdit
     {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
+        public ASPxCheckListBase() { }
+        protected virtual string InputType { get { return "radio"; } }
+        protected override HtmlTextWriterTag TagKey { get { return HtmlTextWriterTag.Span; } }
+        protected override void RenderContents(HtmlTextWriter writer)
         {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
+            foreach (var i in Items)
+            {
+                writer.AddAttribute(HtmlTextWriterAttribute.Type, InputType);
+                writer.AddAttribute(HtmlTextWriterAttribute.Name, UniqueID);
+                writer.AddAttribute(HtmlTextWriterAttribute.Value, Convert.ToString(i.Value));
+                if (i.Selected || Convert.ToString(i.Value) == Convert.ToString(Value)) writer.AddAttribute(HtmlTextWriterAttribute.Checked, "checked");
+                writer.RenderBeginTag(HtmlTextWriterTag.Input);
+                writer.RenderEndTag();
+                writer.WriteEncodedText(i.Text ?? "");
+            }
+        }
+    }
+    public class ASPxRadioButtonList : ASPxCheckListBase { }
+    public class ASPxCheckBoxList : ASPxCheckListBase
+    {
+        protected override string InputType { get { return "checkbox"; } }
+        public List<ListEditItem> SelectedItems { get { return Items.Where(i => i.Selected).ToList(); } }
+        public List<object> SelectedValues { get { return SelectedItems.Select(i => i.Value).ToList(); } }
+        public void UnselectAll() { foreach (var i in Items) i.Selected = false; }
+        public override bool LoadPostData(string postDataKey, NameValueCollection postCollection)
+        {
+            var posted = postCollection.GetValues(postDataKey) ?? new string[0];
+            bool changed = false;
+            foreach (var i in Items) { bool s = posted.Contains(Convert.ToString(i.Value)); changed |= s != i.Selected; i.Selected = s; }
+            return changed;
         }
     }
 
-    public class ASPxDateEdit : TextBox
+    public class ASPxTokenBox : ASPxListEdit
     {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
+        public TokenCollection Tokens { get; } = new TokenCollection();
+        public override object Value { get { return string.Join(",", Tokens); } set { Tokens.Clear(); if (value != null) Tokens.AddRange(Convert.ToString(value).Split(new[] { ',' }, StringSplitOptions.RemoveEmptyEntries)); } }
+        protected override HtmlTextWriterTag TagKey { get { return HtmlTextWriterTag.Input; } }
+        protected override void AddAttributesToRender(HtmlTextWriter writer) { writer.AddAttribute(HtmlTextWriterAttribute.Value, Convert.ToString(Value)); base.AddAttributesToRender(writer); }
+        protected override void RenderContents(HtmlTextWriter writer) { }
+        protected override void SetPostedText(string text) { Value = text; }
+    }
+    public class TokenCollection : List<string> { }
+
+    public class ASPxDropDownEdit : ASPxTextBoxBase { public object KeyValue { get; set; } }
+
+    public class ASPxCheckBox : ASPxEdit
+    {
+        public string Text { get; set; }
+        public object ValueChecked { get; set; } = true;
+        public object ValueUnchecked { get; set; } = false;
+        public object ValueGrayed { get; set; }
+        public bool AllowGrayed { get; set; }
+        public bool Checked { get { return ViewState["c"] as bool? ?? false; } set { ViewState["c"] = value; } }
+        public CheckState CheckState { get { return Checked ? CheckState.Checked : CheckState.Unchecked; } set { Checked = value == CheckState.Checked; } }
+        public override object Value { get { return Checked ? ValueChecked : ValueUnchecked; } set { Checked = Equals(value, ValueChecked) || Convert.ToString(value) == Convert.ToString(ValueChecked) || Convert.ToString(value) == "1"; } }
+        public event EventHandler CheckedChanged;
+        protected virtual string InputType { get { return "checkbox"; } }
+        protected virtual string InputName { get { return UniqueID; } }
+        protected override HtmlTextWriterTag TagKey { get { return HtmlTextWriterTag.Span; } }
+        protected override void AddAttributesToRender(HtmlTextWriter writer) { base.AddAttributesToRender(writer); }
+        protected override void RenderContents(HtmlTextWriter writer)
         {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
+            writer.AddAttribute(HtmlTextWriterAttribute.Type, InputType);
+            writer.AddAttribute(HtmlTextWriterAttribute.Id, ClientID + "_I");
+            writer.AddAttribute(HtmlTextWriterAttribute.Name, InputName);
+            writer.AddAttribute(HtmlTextWriterAttribute.Value, UniqueID);
+            if (Checked) writer.AddAttribute(HtmlTextWriterAttribute.Checked, "checked");
+            if (AutoPostBack && Page != null) writer.AddAttribute(HtmlTextWriterAttribute.Onclick, Page.ClientScript.GetPostBackEventReference(this, ""));
+            writer.RenderBeginTag(HtmlTextWriterTag.Input);
+            writer.RenderEndTag();
+            if (!string.IsNullOrEmpty(Text)) { writer.AddAttribute(HtmlTextWriterAttribute.For, ClientID + "_I"); writer.RenderBeginTag(HtmlTextWriterTag.Label); writer.WriteEncodedText(Text); writer.RenderEndTag(); }
+        }
+        public override bool LoadPostData(string postDataKey, NameValueCollection postCollection)
+        {
+            if (ReadOnly || !Enabled) return false;
+            var posted = postCollection.GetValues(InputName) ?? new string[0];
+            bool now = posted.Contains(UniqueID), changed = now != Checked;
+            Checked = now;
+            if (changed) CheckedChanged?.Invoke(this, EventArgs.Empty);
+            return changed;
         }
     }
-
-    public class ASPxTimeEdit : TextBox
+    public class ASPxRadioButton : ASPxCheckBox
     {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
+        public string GroupName { get; set; }
+        protected override string InputType { get { return "radio"; } }
+        protected override string InputName { get { return string.IsNullOrEmpty(GroupName) ? UniqueID : (NamingContainer == null ? GroupName : NamingContainer.UniqueID + "$" + GroupName); } }
     }
 
-    public class ASPxButtonEdit : TextBox
+    /// <summary>Static editors: label, hyperlink, images, progress bar.</summary>
+    public class ASPxStaticEdit : ASPxEditBase
     {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
+        public ASPxStaticEdit() { }
+        public ASPxStaticEdit(HtmlTextWriterTag tag) : base(tag) { }
+    }
+    public class ASPxLabel : ASPxStaticEdit
+    {
+        public string Text { get { return Convert.ToString(Value); } set { Value = value; } }
+        public string AssociatedControlID { get; set; }
+        protected override void RenderContents(HtmlTextWriter writer) { if (EncodeHtml) writer.WriteEncodedText(Text); else writer.Write(Text); }
+    }
+    public class ASPxHyperLink : ASPxStaticEdit
+    {
+        public ASPxHyperLink() : base(HtmlTextWriterTag.A) { }
+        public string Text { get; set; }
+        public string NavigateUrl { get; set; }
+        public string Target { get; set; }
+        public string ImageUrl { get; set; }
         protected override void AddAttributesToRender(HtmlTextWriter writer)
         {
+            if (!string.IsNullOrEmpty(NavigateUrl)) writer.AddAttribute(HtmlTextWriterAttribute.Href, ResolveClientUrl(NavigateUrl));
+            if (!string.IsNullOrEmpty(Target)) writer.AddAttribute(HtmlTextWriterAttribute.Target, Target);
             base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
         }
+        protected override void RenderContents(HtmlTextWriter writer) { writer.WriteEncodedText(Text ?? ""); }
     }
-
-    public class ASPxDropDownEdit : TextBox
+    public class ASPxImageBase : ASPxStaticEdit
     {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
+        public ASPxImageBase() : base(HtmlTextWriterTag.Img) { }
+        public string ImageUrl { get; set; }
+        public string AlternateText { get; set; }
         protected override void AddAttributesToRender(HtmlTextWriter writer)
         {
+            writer.AddAttribute(HtmlTextWriterAttribute.Src, ImageSource());
+            writer.AddAttribute(HtmlTextWriterAttribute.Alt, AlternateText ?? "");
             base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
         }
+        protected virtual string ImageSource() { return string.IsNullOrEmpty(ImageUrl) ? "" : ResolveClientUrl(ImageUrl); }
+    }
+    public class ASPxImage : ASPxImageBase { }
+    public class ASPxBinaryImage : ASPxImageBase
+    {
+        public byte[] ContentBytes { get { return Value as byte[]; } set { Value = value; } }
+        protected override string ImageSource() { return ContentBytes == null ? base.ImageSource() : "data:image/png;base64," + Convert.ToBase64String(ContentBytes); }
+    }
+    public class ASPxProgressBar : ASPxStaticEdit
+    {
+        public decimal Position { get; set; }
+        public decimal Minimum { get; set; }
+        public decimal Maximum { get; set; } = 100;
+        protected override void RenderContents(HtmlTextWriter writer) { writer.Write(Position.ToString("0", CultureInfo.InvariantCulture) + "%"); }
     }
 
-    public class ASPxTokenBox : TextBox
+    /// <summary>A button: a submit input that raises Click on the server (or only its client click when AutoPostBack is off).</summary>
+    public class ASPxButton : ASPxWebControl, IPostBackEventHandler, IButtonControl
     {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
+        public ASPxButton() : base(HtmlTextWriterTag.Input) { }
+        public string Text { get; set; }
+        public bool AutoPostBack { get; set; } = true;
+        public bool Checked { get; set; }
+        public string GroupName { get; set; }
+        public string ImageUrl { get; set; }
+        public bool CausesValidation { get; set; } = true;
+        public string ValidationGroup { get; set; }
+        public string CommandName { get; set; }
+        public string CommandArgument { get; set; }
+        public string PostBackUrl { get; set; }
+        public bool UseSubmitBehavior { get; set; } = true;
+        public event EventHandler Click;
+        public event CommandEventHandler Command;
+        public void RaisePostBackEvent(string eventArgument)
+        {
+            if (CausesValidation && Page != null) Page.Validate(ValidationGroup);
+            Click?.Invoke(this, EventArgs.Empty);
+            Command?.Invoke(this, new CommandEventArgs(CommandName, CommandArgument));
+        }
         protected override void AddAttributesToRender(HtmlTextWriter writer)
         {
+            writer.AddAttribute(HtmlTextWriterAttribute.Type, AutoPostBack && UseSubmitBehavior ? "submit" : "button");
+            writer.AddAttribute(HtmlTextWriterAttribute.Name, UniqueID);
+            writer.AddAttribute(HtmlTextWriterAttribute.Value, Text ?? "");
+            string click = ClientSideEvents.Click;
+            if (!string.IsNullOrEmpty(click)) writer.AddAttribute(HtmlTextWriterAttribute.Onclick, "(" + click + ")(window['" + (ClientInstanceName ?? ClientID) + "'] || this, {processOnServer: " + (AutoPostBack ? "true" : "false") + "});");
             base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
         }
+        protected override void OnPreRender(EventArgs e) { base.OnPreRender(e); if (Page != null) Page.RegisterRequiresRaiseEvent(this); }
     }
 
-    public class ASPxComboBox : DropDownList
+    /// <summary>File upload: an input of type file; FileUploadComplete is raised for each posted file.</summary>
+    public class ASPxUploadControl : ASPxWebControl, IPostBackDataHandler
     {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
+        public ASPxUploadControl() : base(HtmlTextWriterTag.Input) { }
+        public ValidationSettings ValidationSettings { get; } = new ValidationSettings();
+        public bool ShowUploadButton { get; set; }
+        public List<UploadedFile> UploadedFiles { get; } = new List<UploadedFile>();
+        public UploadedFile UploadedFile { get { return UploadedFiles.FirstOrDefault(); } }
+        public bool HasFile { get { return UploadedFiles.Any(f => f.IsValid); } }
+        public event EventHandler<FileUploadCompleteEventArgs> FileUploadComplete;
+        protected override void OnPreRender(EventArgs e)
+        {
+            base.OnPreRender(e);
+            if (Page != null) { Page.RegisterRequiresPostBack(this); if (Page.Form != null) Page.Form.Enctype = "multipart/form-data"; }
+        }
+        public bool LoadPostData(string postDataKey, NameValueCollection postCollection)
+        {
+            UploadedFiles.Clear();
+            var files = HttpContext.Current.Request.Files;
+            for (int i = 0; i < files.Count; i++)
+                if (files.AllKeys[i] == UniqueID) UploadedFiles.Add(new UploadedFile(files[i]));
+            return UploadedFiles.Count > 0;
+        }
+        public void RaisePostDataChangedEvent()
+        {
+            foreach (var f in UploadedFiles) FileUploadComplete?.Invoke(this, new FileUploadCompleteEventArgs(f));
+        }
         protected override void AddAttributesToRender(HtmlTextWriter writer)
         {
+            writer.AddAttribute(HtmlTextWriterAttribute.Type, "file");
+            writer.AddAttribute(HtmlTextWriterAttribute.Name, UniqueID);
             base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
         }
     }
-
-    public class ASPxListBox : ListBox
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class ASPxCheckBoxList : CheckBoxList
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class ASPxRadioButtonList : RadioButtonList
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class ASPxProgressBar : Label
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class ASPxUploadControl : FileUpload
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class ASPxPanel : Panel
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class ASPxRoundPanel : Panel
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class ASPxCallbackPanel : Panel
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class ASPxPopupControl : Panel
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class PopupControlContentControl : Panel
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class PanelContent : Panel
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class SplitterContentControl : Panel
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class ContentControl : Panel
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class ASPxCallback : Panel
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class ASPxLoadingPanel : Panel
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class ASPxGlobalEvents : Panel
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class ASPxHint : Panel
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class ASPxPageControl : Panel
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class ASPxTabControl : Panel
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class ASPxSplitter : Panel
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class ASPxRibbon : Panel
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class ASPxGridLookup : Panel
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class ASPxGridViewExporter : Panel
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class ASPxDataView : Panel
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
-    public class ASPxTreeView : Panel
-    {
-        public string ClientInstanceName { get; set; }
-        public bool ClientVisible { get { return ViewState["cv"] as bool? ?? true; } set { ViewState["cv"] = value; } }
-        public bool ClientEnabled { get { return ViewState["ce"] as bool? ?? true; } set { ViewState["ce"] = value; } }
-        public Dictionary<string, object> JSProperties { get; } = new Dictionary<string, object>();
-        public ClientSideEvents ClientSideEvents { get; } = new ClientSideEvents();
-        protected override void AddAttributesToRender(HtmlTextWriter writer)
-        {
-            base.AddAttributesToRender(writer);
-            WebControlHelper.AddClientAttributes(this, writer, ClientInstanceName, ClientVisible);
-        }
-    }
-
 }
