@@ -13,6 +13,9 @@ namespace DevExpress.Web
         public object Value2 { get; }
         public int Result { get; set; }
         public bool Handled { get; set; }
+        public DevExpress.Data.ColumnSortOrder SortOrder { get; set; }
+        public int ListSourceRowIndex1 { get; set; }
+        public int ListSourceRowIndex2 { get; set; }
     }
     public class FileUploadCompleteEventArgs : EventArgs
     {
@@ -50,7 +53,7 @@ namespace DevExpress.Web
     }
     public class ASPxGridViewEditorEventArgs : EventArgs { public GridViewDataColumn Column { get; set; } public WebControl Editor { get; set; } public object Value { get; set; } public int VisibleIndex { get; set; } public object KeyValue { get; set; } }
     public class ASPxGridViewClientJSPropertiesEventArgs : EventArgs { public System.Collections.Generic.Dictionary<string, object> Properties { get; } = new System.Collections.Generic.Dictionary<string, object>(); }
-    public class ASPxGridViewExportRenderingEventArgs : EventArgs { public GridViewDataColumn Column { get; set; } public object Value { get; set; } public string Text { get; set; } public GridViewRowType RowType { get; set; } public int VisibleIndex { get; set; } }
+    public class ASPxGridViewExportRenderingEventArgs : EventArgs { public DevExpress.XtraPrinting.BrickStyle BrickStyle { get; } = new DevExpress.XtraPrinting.BrickStyle(); public object ImageValue { get; set; } public GridViewDataColumn Column { get; set; } public object Value { get; set; } public string Text { get; set; } public GridViewRowType RowType { get; set; } public int VisibleIndex { get; set; } }
     public class ASPxGridViewCustomButtonCallbackEventArgs : EventArgs { public string ButtonID { get; set; } public int VisibleIndex { get; set; } }
     public class ASPxGridViewColumnDataEventArgs : EventArgs { public GridViewColumn Column { get; set; } public int ListSourceRowIndex { get; set; } public object Value { get; set; } public bool IsGetData { get; set; } }
 }

@@ -7,14 +7,27 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Data;
 using System.Web.UI;
+using System.Linq;
+using System.Web;
 using System.Web.UI.WebControls;
 
 namespace DevExpress.Web
 {
     public enum GridViewRowType { Data, Group, Header, Filter, Footer, EmptyDataRow, InlineEdit, EditForm, Detail, Preview, PagerRow, Title, EditingErrorRow }
 
+    public class Paddings { public Unit Padding { get; set; } public Unit PaddingLeft { get; set; } public Unit PaddingRight { get; set; } public Unit PaddingTop { get; set; } public Unit PaddingBottom { get; set; } }
+    public class AppearanceStyle : TableItemStyle { public Paddings Paddings { get; } = new Paddings(); }
+    public class EditPropertiesBase { public string DisplayFormatString { get; set; } public object DataSource { get; set; } public string TextField { get; set; } public string ValueField { get; set; } }
+    public class GridViewDataColumnSettings { public DevExpress.Utils.DefaultBoolean AllowHeaderFilter { get; set; } public DevExpress.Utils.DefaultBoolean AllowSort { get; set; } public DevExpress.Utils.DefaultBoolean AllowAutoFilter { get; set; } }
+
     public class GridViewColumn
     {
+        public string FieldName { get; set; }
+        public AppearanceStyle CellStyle { get; } = new AppearanceStyle();
+        public AppearanceStyle HeaderStyle { get; } = new AppearanceStyle();
+        public int ExportWidth { get; set; }
+        public ITemplate HeaderTemplate { get; set; }
+        public ITemplate DataItemTemplate { get; set; }
         public string Name { get; set; }
         public string Caption { get; set; }
         public bool Visible { get; set; } = true;
@@ -28,8 +41,11 @@ namespace DevExpress.Web
         public GridViewDataColumn() { }
         public GridViewDataColumn(string fieldName) { FieldName = fieldName; Caption = fieldName; }
         public GridViewDataColumn(string fieldName, string caption) { FieldName = fieldName; Caption = caption; }
-        public string FieldName { get; set; }
-        public ITemplate DataItemTemplate { get; set; }
+        public EditPropertiesBase PropertiesEdit { get; } = new EditPropertiesBase();
+        public GridViewDataColumnSettings Settings { get; } = new GridViewDataColumnSettings();
+        public DevExpress.Data.ColumnSortOrder SortOrder { get; set; }
+        public int SortIndex { get; set; } = -1;
+        public int GroupIndex { get; set; } = -1;
     }
     public class GridViewDataTextColumn : GridViewDataColumn
     {
@@ -37,7 +53,50 @@ namespace DevExpress.Web
         public GridViewDataTextColumn(string fieldName) : base(fieldName) { }
         public GridViewDataTextColumn(string fieldName, string caption) : base(fieldName, caption) { }
     }
-    public class GridViewCommandColumn : GridViewColumn { }
+    public class GridViewDataDateColumn : GridViewDataColumn { public GridViewDataDateColumn() { } public GridViewDataDateColumn(string f) : base(f) { } public EditPropertiesBase PropertiesDateEdit { get { return PropertiesEdit; } } }
+    public class GridViewDataComboBoxColumn : GridViewDataColumn { public GridViewDataComboBoxColumn() { } public GridViewDataComboBoxColumn(string f) : base(f) { } public EditPropertiesBase PropertiesComboBox { get { return PropertiesEdit; } } }
+    public class GridViewDataImageColumn : GridViewDataColumn { public GridViewDataImageColumn() { } public GridViewDataImageColumn(string f) : base(f) { } }
+    public class GridViewCommandColumn : GridViewColumn { public bool ShowSelectCheckbox { get; set; } }
+    public enum GridViewEditingMode { Inline, EditForm, EditFormAndDisplayRow, PopupEditForm, Batch }
+    public enum GridViewBatchEditMode { Cell, Row }
+    
+    /// <summary>The control that a cell template is instantiated in: its row's data item and index.</summary>
+    public class GridViewDataItemTemplateContainer : Control, INamingContainer, IDataItemContainer
+    {
+        public GridViewDataItemTemplateContainer(ASPxGridView grid, object row, int visibleIndex, GridViewColumn column) { Grid = grid; DataItem = row; VisibleIndex = visibleIndex; Column = column; }
+        public ASPxGridView Grid { get; }
+        public object DataItem { get; }
+        public int VisibleIndex { get; }
+        public GridViewColumn Column { get; }
+        public object KeyValue { get { return Grid.GetRowValues(VisibleIndex, Grid.KeyFieldName); } }
+        public string Text { get { return Convert.ToString(Column?.FieldName == null ? null : Grid.GetRowValues(VisibleIndex, Column.FieldName)); } }
+        public int DataItemIndex { get { return VisibleIndex; } }
+        public int DisplayIndex { get { return VisibleIndex; } }
+    }
+    public class GridViewHeaderTemplateContainer : Control, INamingContainer { public GridViewHeaderTemplateContainer(GridViewColumn column) { Column = column; } public GridViewColumn Column { get; } }
+    public class GridViewEditItemTemplateContainer : GridViewDataItemTemplateContainer { public GridViewEditItemTemplateContainer(ASPxGridView g, object r, int i, GridViewColumn c) : base(g, r, i, c) { } }
+
+    public class ASPxSummaryItem
+    {
+        public ASPxSummaryItem() { }
+        public ASPxSummaryItem(string fieldName, DevExpress.Data.SummaryItemType type) { FieldName = fieldName; SummaryType = type; }
+        public string FieldName { get; set; }
+        public string ShowInColumn { get; set; }
+        public string ShowInGroupFooterColumn { get; set; }
+        public string DisplayFormat { get; set; }
+        public DevExpress.Data.SummaryItemType SummaryType { get; set; }
+    }
+    public class ASPxSummaryItemCollection : Collection<ASPxSummaryItem> { }
+
+    public class GridViewBehaviorSettings { public bool AllowGroup { get; set; } = true; public bool AllowFocusedRow { get; set; } public bool AllowSort { get; set; } = true; public bool AllowSelectSingleRowOnly { get; set; } public bool AllowSelectByRowClick { get; set; } }
+    public class GridViewTextSettings { public string EmptyDataRow { get; set; } }
+    public class GridViewSettings { public bool ShowFooter { get; set; } public bool ShowPreview { get; set; } public bool ShowColumnHeaders { get; set; } = true; public int VerticalScrollableHeight { get; set; } public GridLines GridLines { get; set; } }
+    public class GridViewBatchEditSettings { public GridViewBatchEditMode EditMode { get; set; } }
+    public class GridViewEditingSettings { public int EditFormColumnCount { get; set; } = 2; public GridViewEditingMode Mode { get; set; } public GridViewBatchEditSettings BatchEditSettings { get; } = new GridViewBatchEditSettings(); }
+    public class GridViewPagerSettings { public int PageSize { get; set; } = 10; public PagerMode Mode { get; set; } }
+    public enum PagerMode { ShowPager, ShowAllRecords, EndlessPaging }
+    public class GridViewTemplates { public ITemplate EditForm { get; set; } }
+    public class GridViewStyles { public AppearanceStyle Header { get; } = new AppearanceStyle(); public AppearanceStyle Cell { get; } = new AppearanceStyle(); public AppearanceStyle AlternatingRow { get; } = new AppearanceStyle(); public AppearanceStyle AlternatingRowCell { get; } = new AppearanceStyle(); public AppearanceStyle Indent { get; } = new AppearanceStyle(); public AppearanceStyle IndentWithButton { get; } = new AppearanceStyle(); }
 
     public class GridViewColumnCollection : Collection<GridViewColumn>
     {
@@ -51,7 +110,7 @@ namespace DevExpress.Web
                 return null;
             }
         }
-        protected override void InsertItem(int index, GridViewColumn item) { item.Grid = Grid; base.InsertItem(index, item); }
+        protected override void InsertItem(int index, GridViewColumn item) { item.Grid = Grid; base.InsertItem(index, item); for (int i = 0; i < Count; i++) this[i].Index = i; }
     }
 
     public class Collection<T> : System.Collections.ObjectModel.Collection<T>
@@ -108,24 +167,64 @@ namespace DevExpress.Web
     public delegate void ASPxGridViewTableDataCellEventHandler(object sender, ASPxGridViewTableDataCellEventArgs e);
     public delegate void ASPxGridViewCustomCallbackEventHandler(object sender, ASPxGridViewCustomCallbackEventArgs e);
 
-    public class ASPxGridView : ASPxWebControl, IPostBackEventHandler
+    public class ASPxGridBase : ASPxWebControl { public ASPxGridBase() : base(HtmlTextWriterTag.Div) { } }
+
+    public class ASPxGridView : ASPxGridBase, IPostBackEventHandler
     {
         readonly List<object> rows = new List<object>();
-        public ASPxGridView() : base(HtmlTextWriterTag.Div) { Columns = new GridViewColumnCollection { Grid = this }; Selection = new GridViewSelection(this); }
+        readonly Dictionary<string, GridViewDataItemTemplateContainer> cells = new Dictionary<string, GridViewDataItemTemplateContainer>();
+        readonly Dictionary<GridViewColumn, GridViewHeaderTemplateContainer> headers = new Dictionary<GridViewColumn, GridViewHeaderTemplateContainer>();
+        Control editForm;
+        public ASPxGridView() { Columns = new GridViewColumnCollection { Grid = this }; Selection = new GridViewSelection(this); }
         public object DataSource { get; set; }
         public string DataSourceID { get; set; }
         public string KeyFieldName { get; set; }
+        public string PreviewFieldName { get; set; }
+        public string FilterExpression { get; set; }
         public GridViewColumnCollection Columns { get; }
+        public List<GridViewColumn> VisibleColumns { get { return Columns.Where(c => c.Visible).ToList(); } }
         public GridViewSelection Selection { get; }
         public int FocusedRowIndex { get; set; } = -1;
         public int PageIndex { get; set; }
         public int VisibleRowCount { get { return rows.Count; } }
         public bool AutoGenerateColumns { get; set; } = true;
+        public int EditingRowVisibleIndex { get; private set; } = -1;
+        public bool IsEditing { get { return EditingRowVisibleIndex >= 0; } }
+        public GridViewBehaviorSettings SettingsBehavior { get; } = new GridViewBehaviorSettings();
+        public GridViewTextSettings SettingsText { get; } = new GridViewTextSettings();
+        public GridViewSettings Settings { get; } = new GridViewSettings();
+        public GridViewEditingSettings SettingsEditing { get; } = new GridViewEditingSettings();
+        public GridViewPagerSettings SettingsPager { get; } = new GridViewPagerSettings();
+        public GridViewTemplates Templates { get; } = new GridViewTemplates();
+        public GridViewStyles Styles { get; } = new GridViewStyles();
+        public ASPxSummaryItemCollection TotalSummary { get; } = new ASPxSummaryItemCollection();
+        public ASPxSummaryItemCollection GroupSummary { get; } = new ASPxSummaryItemCollection();
+        public object MasterKeyValue { get; set; }
         public event ASPxGridViewTableRowEventHandler HtmlRowPrepared;
         public event ASPxGridViewTableRowEventHandler HtmlRowCreated;
         public event ASPxGridViewTableDataCellEventHandler HtmlDataCellPrepared;
         public event ASPxGridViewCustomCallbackEventHandler CustomCallback;
+        public event EventHandler<ASPxGridViewCustomButtonCallbackEventArgs> CustomButtonCallback;
         public event EventHandler DataBound;
+        public event EventHandler<CustomColumnSortEventArgs> CustomColumnSort;
+
+        public void BeginUpdate() { }
+        public void EndUpdate() { }
+        public void ExpandAll() { }
+        public void ClearSort() { foreach (var c in Columns.OfType<GridViewDataColumn>()) { c.SortOrder = DevExpress.Data.ColumnSortOrder.None; c.SortIndex = -1; } }
+        public void SortBy(GridViewColumn column, DevExpress.Data.ColumnSortOrder order)
+        {
+            if (column is GridViewDataColumn d) { d.SortOrder = order; d.SortIndex = 0; }
+            SortRows();
+        }
+        public int GroupBy(GridViewColumn column) { if (column is GridViewDataColumn d) d.GroupIndex = 0; return 0; }
+        public bool IsGroupRow(int visibleIndex) { return false; }
+        public object GetGroupSummaryValue(int visibleIndex, ASPxSummaryItem item) { return null; }
+        public object GetMasterRowKeyValue() { return MasterKeyValue; }
+        public void StartEdit(int visibleIndex) { EditingRowVisibleIndex = visibleIndex; }
+        public void CancelEdit() { EditingRowVisibleIndex = -1; }
+        public void UpdateEdit() { EditingRowVisibleIndex = -1; }
+        public void ScrollToVisibleIndexOnClient(int visibleIndex) { FocusedRowIndex = visibleIndex; }
 
         public override void DataBind()
         {
@@ -134,11 +233,73 @@ namespace DevExpress.Web
             IEnumerable src = DataSource as IEnumerable;
             if (DataSource is DataTable dt) src = dt.DefaultView;
             else if (DataSource is DataSet ds && ds.Tables.Count > 0) src = ds.Tables[0].DefaultView;
+            if (src is DataView view && !string.IsNullOrEmpty(FilterExpression))
+            {
+                try { view = new DataView(view.Table, FilterExpression, view.Sort, view.RowStateFilter); src = view; } catch (Exception) { }
+            }
             if (src != null) foreach (object o in src) rows.Add(o);
             if (Columns.Count == 0 && AutoGenerateColumns && src is DataView dv)
                 foreach (DataColumn c in dv.Table.Columns) Columns.Add(new GridViewDataTextColumn(c.ColumnName));
+            SortRows();
+            CreateTemplates();
             DataBound?.Invoke(this, EventArgs.Empty);
         }
+
+        void SortRows()
+        {
+            var col = Columns.OfType<GridViewDataColumn>().FirstOrDefault(c => c.SortOrder != DevExpress.Data.ColumnSortOrder.None);
+            if (col == null) return;
+            Comparison<object> cmp = (a, b) =>
+            {
+                var e = new CustomColumnSortEventArgs(col, Field(a, col.FieldName), Field(b, col.FieldName)) { SortOrder = col.SortOrder, ListSourceRowIndex1 = rows.IndexOf(a), ListSourceRowIndex2 = rows.IndexOf(b) };
+                CustomColumnSort?.Invoke(this, e);
+                int r = e.Handled ? e.Result : Comparer.Default.Compare(e.Value1 is DBNull ? null : e.Value1, e.Value2 is DBNull ? null : e.Value2);
+                return col.SortOrder == DevExpress.Data.ColumnSortOrder.Descending ? -r : r;
+            };
+            var sorted = rows.ToList();
+            sorted.Sort(cmp);
+            rows.Clear(); rows.AddRange(sorted);
+        }
+
+        void CreateTemplates()
+        {
+            foreach (var c in cells.Values) Controls.Remove(c);
+            foreach (var h in headers.Values) Controls.Remove(h);
+            cells.Clear(); headers.Clear();
+            for (int i = 0; i < rows.Count; i++)
+                foreach (GridViewColumn c in Columns)
+                    if (c.DataItemTemplate != null)
+                    {
+                        var cont = new GridViewDataItemTemplateContainer(this, rows[i], i, c) { ID = "cell" + i + "_" + c.Index };
+                        c.DataItemTemplate.InstantiateIn(cont);
+                        Controls.Add(cont);
+                        cont.DataBind();
+                        cells[i + "|" + c.Index] = cont;
+                    }
+            foreach (GridViewColumn c in Columns)
+                if (c.HeaderTemplate != null)
+                {
+                    var h = new GridViewHeaderTemplateContainer(c) { ID = "header" + c.Index };
+                    c.HeaderTemplate.InstantiateIn(h);
+                    Controls.Add(h);
+                    headers[c] = h;
+                }
+            if (Templates.EditForm != null && editForm == null)
+            {
+                editForm = new Control { ID = "editform" };
+                Templates.EditForm.InstantiateIn(editForm);
+                Controls.Add(editForm);
+            }
+        }
+
+        public Control FindRowCellTemplateControl(int visibleIndex, GridViewDataColumn column, string id)
+        {
+            GridViewDataItemTemplateContainer c;
+            if (column == null) { foreach (var kv in cells) if (kv.Key.StartsWith(visibleIndex + "|")) { var f = kv.Value.FindControl(id); if (f != null) return f; } return null; }
+            return cells.TryGetValue(visibleIndex + "|" + column.Index, out c) ? c.FindControl(id) : null;
+        }
+        public Control FindHeaderTemplateControl(GridViewColumn column, string id) { GridViewHeaderTemplateContainer h; return column != null && headers.TryGetValue(column, out h) ? h.FindControl(id) : null; }
+        public Control FindEditFormTemplateControl(string id) { return editForm?.FindControl(id); }
 
         static object Field(object row, string name)
         {
@@ -158,52 +319,98 @@ namespace DevExpress.Web
             for (int i = 0; i < names.Length; i++) values[i] = Field(rows[visibleIndex], names[i]);
             return values;
         }
-        public object GetRowValuesByKeyValue(object keyValue, params string[] fieldNames)
+        public int FindVisibleIndexByKeyValue(object keyValue)
         {
             for (int i = 0; i < rows.Count; i++)
-                if (Equals(Convert.ToString(Field(rows[i], KeyFieldName)), Convert.ToString(keyValue))) return GetRowValues(i, fieldNames);
-            return null;
+                if (Convert.ToString(Field(rows[i], KeyFieldName)) == Convert.ToString(keyValue)) return i;
+            return -1;
+        }
+        public object GetRowValuesByKeyValue(object keyValue, params string[] fieldNames)
+        {
+            int i = FindVisibleIndexByKeyValue(keyValue);
+            return i < 0 ? null : GetRowValues(i, fieldNames);
         }
         public object GetRow(int visibleIndex) { return visibleIndex >= 0 && visibleIndex < rows.Count ? rows[visibleIndex] : null; }
+        public DataRow GetDataRow(int visibleIndex) { return (GetRow(visibleIndex) as DataRowView)?.Row ?? GetRow(visibleIndex) as DataRow; }
         public List<object> GetSelectedFieldValues(params string[] fieldNames)
         {
             var list = new List<object>();
-            foreach (int i in Selection.rows) list.Add(GetRowValues(i, fieldNames));
+            foreach (int i in Selection.rows.OrderBy(x => x)) list.Add(GetRowValues(i, fieldNames));
             return list;
         }
 
+        /// <summary>A post-back to the grid: "SELECT|i" selects (and focuses) a row, "CUSTOMBUTTON|id|i" a custom
+        /// button, anything else is the custom callback's parameter.</summary>
         public void RaisePostBackEvent(string eventArgument)
         {
-            CustomCallback?.Invoke(this, new ASPxGridViewCustomCallbackEventArgs(eventArgument));
+            string[] p = (eventArgument ?? "").Split('|');
+            if (p[0] == "SELECT" && p.Length > 1) { int i = int.Parse(p[1]); if (SettingsBehavior.AllowSelectSingleRowOnly) Selection.UnselectAll(); Selection.SelectRow(i); FocusedRowIndex = i; }
+            else if (p[0] == "CUSTOMBUTTON" && p.Length > 2) CustomButtonCallback?.Invoke(this, new ASPxGridViewCustomButtonCallbackEventArgs { ButtonID = p[1], VisibleIndex = int.Parse(p[2]) });
+            else CustomCallback?.Invoke(this, new ASPxGridViewCustomCallbackEventArgs(eventArgument));
         }
 
         protected override void RenderContents(HtmlTextWriter writer)
         {
             var table = new Table { CssClass = "dxgvTable" };
-            var header = new TableRow();
-            var cols = new List<GridViewColumn>();
-            foreach (GridViewColumn c in Columns) if (c.Visible) cols.Add(c);
-            foreach (var c in cols) header.Cells.Add(new TableHeaderCell { Text = System.Web.HttpUtility.HtmlEncode(c.Caption ?? (c as GridViewDataColumn)?.FieldName ?? c.Name) });
-            table.Rows.Add(header);
+            var cols = VisibleColumns;
+            if (Settings.ShowColumnHeaders)
+            {
+                var header = new TableRow();
+                foreach (var c in cols) header.Cells.Add(new TableHeaderCell { Text = headers.ContainsKey(c) ? "" : HttpUtility.HtmlEncode(c.Caption ?? c.FieldName ?? c.Name) });
+                table.Rows.Add(header);
+            }
+            if (rows.Count == 0 && !string.IsNullOrEmpty(SettingsText.EmptyDataRow))
+            {
+                var tr = new TableRow();
+                tr.Cells.Add(new TableCell { Text = HttpUtility.HtmlEncode(SettingsText.EmptyDataRow), ColumnSpan = Math.Max(1, cols.Count) });
+                table.Rows.Add(tr);
+            }
             for (int i = 0; i < rows.Count; i++)
             {
                 var tr = new TableRow();
                 object key = Field(rows[i], KeyFieldName);
                 foreach (var c in cols)
                 {
+                    object v = Field(rows[i], c.FieldName);
                     var d = c as GridViewDataColumn;
-                    object v = d == null ? null : Field(rows[i], d.FieldName);
-                    var cell = new TableCell { Text = System.Web.HttpUtility.HtmlEncode(Convert.ToString(v)) };
+                    string text = Convert.ToString(v);
+                    if (d != null && !string.IsNullOrEmpty(d.PropertiesEdit.DisplayFormatString) && v != null && !(v is DBNull))
+                        text = string.Format(d.PropertiesEdit.DisplayFormatString.Contains("{") ? d.PropertiesEdit.DisplayFormatString : "{0:" + d.PropertiesEdit.DisplayFormatString + "}", v);
+                    var cell = new TableCell { Text = cells.ContainsKey(i + "|" + c.Index) ? "" : HttpUtility.HtmlEncode(text) };
+                    cell.Attributes["data-field"] = c.FieldName ?? c.Name ?? "";
                     tr.Cells.Add(cell);
                     if (d != null) HtmlDataCellPrepared?.Invoke(this, new ASPxGridViewTableDataCellEventArgs(cell, d, i, key, v) { Grid = this });
                 }
+                tr.Attributes["data-key"] = Convert.ToString(key);
+                tr.Attributes["onclick"] = Page == null ? "" : Page.ClientScript.GetPostBackEventReference(this, "SELECT|" + i);
                 if (Selection.IsRowSelected(i) || FocusedRowIndex == i) tr.CssClass = "dxgvFocusedRow";
                 HtmlRowCreated?.Invoke(this, new ASPxGridViewTableRowEventArgs(tr, i, GridViewRowType.Data, key) { Grid = this });
                 HtmlRowPrepared?.Invoke(this, new ASPxGridViewTableRowEventArgs(tr, i, GridViewRowType.Data, key) { Grid = this });
                 table.Rows.Add(tr);
             }
-            table.RenderControl(writer);
-            base.RenderContents(writer);
+            // the template containers render in their cells
+            table.RenderBeginTag(writer);
+            foreach (TableRow tr in table.Rows)
+            {
+                tr.RenderBeginTag(writer);
+                foreach (TableCell cell in tr.Cells)
+                {
+                    cell.RenderBeginTag(writer);
+                    writer.Write(cell.Text);
+                    int ri = table.Rows.GetRowIndex(tr) - (Settings.ShowColumnHeaders ? 1 : 0), ci = tr.Cells.GetCellIndex(cell);
+                    if (ci < cols.Count)
+                    {
+                        GridViewDataItemTemplateContainer cont;
+                        if (ri >= 0 && cells.TryGetValue(ri + "|" + cols[ci].Index, out cont)) cont.RenderControl(writer);
+                        GridViewHeaderTemplateContainer h;
+                        if (ri < 0 && headers.TryGetValue(cols[ci], out h)) h.RenderControl(writer);
+                    }
+                    cell.RenderEndTag(writer);
+                }
+                tr.RenderEndTag(writer);
+            }
+            table.RenderEndTag(writer);
+            if (IsEditing && editForm != null) editForm.RenderControl(writer);
         }
     }
 }

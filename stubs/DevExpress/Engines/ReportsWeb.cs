@@ -39,6 +39,13 @@ namespace DevExpress.Drawing
 namespace DevExpress.XtraPrinting
 {
     public class BrickGraphics { }
+    public class BrickStyle
+    {
+        public float BorderWidth { get; set; }
+        public DevExpress.Utils.HorzAlignment HorzAlignment { get; private set; }
+        public DevExpress.Utils.VertAlignment VertAlignment { get; private set; }
+        public void SetAlignment(DevExpress.Utils.HorzAlignment horz, DevExpress.Utils.VertAlignment vert) { HorzAlignment = horz; VertAlignment = vert; }
+    }
 }
 
 namespace DevExpress.Pdf

@@ -10,7 +10,7 @@ namespace EvlaVia.eForms
     using DBOperation = DBOperation.clsSQLDBOperation;
     using DevExpress.Web;
     using DevExpress.XtraPrinting.BarCode;
-    using Common = GalbeRio.ModMain;
+    using Common = EvlaVia.Common;
 
     public partial class Reports : Page
     {
