@@ -12,6 +12,7 @@ namespace EvlaVia
     using DBOperation;
     using System.IO;
     using System.Linq;
+    using Resources;
     using System.Collections.Generic;
 
     /// <summary>

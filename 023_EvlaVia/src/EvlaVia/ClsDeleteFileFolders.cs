@@ -4,6 +4,7 @@ using System.Data;
 using System.Linq;
 using System.Web;
 using DBOperation;
+using Resources;
 using System.IO;
 using System.Collections.Generic;
 using System.Security.Cryptography;

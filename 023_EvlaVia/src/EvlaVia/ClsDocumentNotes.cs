@@ -3,6 +3,7 @@ using System.Data.SqlClient;
 using System.Linq;
 using System.Web;
 
+using Resources;
 
 namespace EvlaVia
 {

@@ -4,6 +4,7 @@ namespace EvlaVia {
     using System.Web.UI;
     using System.Web;
     using DevExpress.Web;
+    using Resources;
     using DBOperation;
     using System.Globalization;
     using System.Threading;

@@ -4,6 +4,7 @@ namespace EvlaVia {
     using System.Web.UI;
     using System.Web.UI.WebControls;
     using DevExpress.Web;
+    using Resources;
 
     public partial class ConfigSecurity : Page
     {

@@ -22,11 +22,11 @@ namespace DevExpress.XtraPrinting
     public enum TextAlignment { TopLeft, TopCenter, TopRight, MiddleLeft, MiddleCenter, MiddleRight, BottomLeft, BottomCenter, BottomRight, TopJustify, MiddleJustify, BottomJustify }
     public class CsvExportOptions { }
     public class PrintPreviewOptions { public ActionAfterExport ActionAfterExport { get; set; } public bool ShowOptionsBeforeExport { get; set; } = true; }
-    public class ExportOptions { public PrintPreviewOptions PrintPreview { get; } = new PrintPreviewOptions(); }
+    public class ExportOptions { public PrintPreviewOptions PrintPreview { get; } = new PrintPreviewOptions(); public PdfExportOptions Pdf { get; } = new PdfExportOptions(); }
 
     public class XtraPageSettings
     {
-        public Drawing.Printing.DXPaperKind PaperKind { get; set; } = Drawing.Printing.DXPaperKind.Letter;
+        public DevExpress.Drawing.Printing.DXPaperKind PaperKind { get; set; } = DevExpress.Drawing.Printing.DXPaperKind.Letter;
         public bool Landscape { get; set; }
     }
 
@@ -46,7 +46,7 @@ namespace DevExpress.XtraPrinting
         public PageFooterArea Footer { get; } = new PageFooterArea();
     }
 
-    public class PrintingSystemBase : Component
+    public partial class PrintingSystemBase : Component
     {
         internal readonly List<string> Lines = new List<string>();
         readonly Dictionary<PrintingSystemCommand, CommandVisibility> visibility = new Dictionary<PrintingSystemCommand, CommandVisibility>();

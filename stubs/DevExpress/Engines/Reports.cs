@@ -18,7 +18,7 @@ namespace DevExpress.XtraReports.UI
         public XRBinding Add(string propertyName, object dataSource, string dataMember) { var b = new XRBinding(propertyName, dataSource, dataMember); Add(b); return b; }
     }
 
-    public class XRControl : Component
+    public partial class XRControl : Component
     {
         public string Name { get; set; }
         public string Text { get; set; }
@@ -38,7 +38,7 @@ namespace DevExpress.XtraReports.UI
     public class DetailBand : Band { }
     public class GroupHeaderBand : Band { public List<GroupField> GroupFields { get; } = new List<GroupField>(); }
 
-    public class XtraReport : Band
+    public partial class XtraReport : Band
     {
         public List<Band> Bands { get; } = new List<Band>();
         public object DataSource { get; set; }

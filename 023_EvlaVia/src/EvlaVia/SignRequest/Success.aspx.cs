@@ -11,6 +11,7 @@ using System.IO;
 using DevExpress.Compression;
 using DevExpress.XtraPrinting;
 
+using Resources;
 namespace EvlaVia.SignRequest
 {
     public partial class Success : System.Web.UI.Page
