@@ -122,16 +122,16 @@ namespace EvlaVia
 
                     if (usertype == "NormalUser")
                     {
-                        openfor = Enums_Renamed.UserTypes_Static.NORMALUSER;
+                        openfor = Enums.UserTypes_Static.NORMALUSER;
                     }
                     else if (usertype == "ConcurrentUser")
                     {
-                        openfor = Enums_Renamed.UserTypes_Static.READERUSER;
+                        openfor = Enums.UserTypes_Static.READERUSER;
                     }
 
 
 
-                    if (openfor == Enums_Renamed.UserTypes_Static.NORMALUSER)
+                    if (openfor == Enums.UserTypes_Static.NORMALUSER)
                     {
                         if (StrReadOnlyForAdd == "T")
                         {
@@ -658,7 +658,7 @@ namespace EvlaVia
                         clbxGroup.ClientEnabled = false;
                         txtDesc.ClientEnabled = false;
                     }
-                    if (openfor == Enums_Renamed.UserTypes_Static.READERUSER)
+                    if (openfor == Enums.UserTypes_Static.READERUSER)
                     {
                         chkReadOnly.ClientEnabled = false;
                         chkReadOnly.Checked = false;
@@ -787,11 +787,11 @@ namespace EvlaVia
                 usertype = Request["UserType"].ToString().Trim();
                 if (usertype == "NormalUser")
                 {
-                    openfor = Enums_Renamed.UserTypes_Static.NORMALUSER;
+                    openfor = Enums.UserTypes_Static.NORMALUSER;
                 }
                 else if (usertype == "ConcurrentUser")
                 {
-                    openfor = Enums_Renamed.UserTypes_Static.READERUSER;
+                    openfor = Enums.UserTypes_Static.READERUSER;
                 }
 
                 if (Session["dtGroupFilter"] != null)
@@ -820,7 +820,7 @@ namespace EvlaVia
                             chkAllowWeb.Checked = true;
                             chkAllowWeb.ClientEnabled = true;
 
-                            if (openfor == Enums_Renamed.UserTypes_Static.READERUSER)
+                            if (openfor == Enums.UserTypes_Static.READERUSER)
                             {
                                 chkReadOnly.ClientEnabled = false;
                                 chkReadOnly.Checked = false;
@@ -916,7 +916,7 @@ namespace EvlaVia
                         }
                     }
 
-                    if (openfor == Enums_Renamed.UserTypes_Static.READERUSER)
+                    if (openfor == Enums.UserTypes_Static.READERUSER)
                     {
                         chkReadOnly.ClientEnabled = false;
                         chkReadOnly.Checked = false;
@@ -959,7 +959,7 @@ namespace EvlaVia
                             }
                         }
 
-                        if (openfor == Enums_Renamed.UserTypes_Static.READERUSER)
+                        if (openfor == Enums.UserTypes_Static.READERUSER)
                         {
                             chkReadOnly.ClientEnabled = false;
                             chkReadOnly.Checked = false;
@@ -1050,11 +1050,11 @@ namespace EvlaVia
                 usertype = Request["UserType"].ToString().Trim();
                 if (usertype == "NormalUser")
                 {
-                    openfor = Enums_Renamed.UserTypes_Static.NORMALUSER;
+                    openfor = Enums.UserTypes_Static.NORMALUSER;
                 }
                 else if (usertype == "ConcurrentUser")
                 {
-                    openfor = Enums_Renamed.UserTypes_Static.READERUSER;
+                    openfor = Enums.UserTypes_Static.READERUSER;
                 }
 
                 if (gvUsers.GetRowValues(gvUsers.FocusedRowIndex, "CHANGE").ToString() == "1")
@@ -1080,7 +1080,7 @@ namespace EvlaVia
                     txtDesc.ClientEnabled = true;
                 }
 
-                if (openfor == Enums_Renamed.UserTypes_Static.READERUSER)
+                if (openfor == Enums.UserTypes_Static.READERUSER)
                 {
                     chkReadOnly.ClientEnabled = false;
                     chkReadOnly.Checked = false;
@@ -1120,11 +1120,11 @@ namespace EvlaVia
                 usertype = Request["UserType"].ToString().Trim();
                 if (usertype == "NormalUser")
                 {
-                    openfor = Enums_Renamed.UserTypes_Static.NORMALUSER;
+                    openfor = Enums.UserTypes_Static.NORMALUSER;
                 }
                 else if (usertype == "ConcurrentUser")
                 {
-                    openfor = Enums_Renamed.UserTypes_Static.READERUSER;
+                    openfor = Enums.UserTypes_Static.READERUSER;
                 }
 
 
@@ -1155,7 +1155,7 @@ namespace EvlaVia
                             System.Web.UI.ScriptManager.RegisterClientScriptBlock(this.Page, this.Page.GetType(), "", string.Format("alert(\"" + Resources.messages.GU61 + "\\n{0}\");",""), true);
                             return false;
                         }
-                        if (openfor == Enums_Renamed.UserTypes_Static.NORMALUSER && chkReadOnly.Checked == true)
+                        if (openfor == Enums.UserTypes_Static.NORMALUSER && chkReadOnly.Checked == true)
                         {
                             int NoOfReadUser = noReadOnlyUserCreated();
                             if (NoOfReadUser >= strNoOfUsers_ReadOnly)
@@ -1165,7 +1165,7 @@ namespace EvlaVia
                                 return false;
                             }
                         }
-                        else if (openfor == Enums_Renamed.UserTypes_Static.NORMALUSER && noUserCreated() >= strNoOfUsers)
+                        else if (openfor == Enums.UserTypes_Static.NORMALUSER && noUserCreated() >= strNoOfUsers)
                         {
                             System.Web.UI.ScriptManager.RegisterClientScriptBlock(this.Page, this.Page.GetType(), "", string.Format("alert(\"" + Resources.messages.GU18 + "\\n{0}\");",""), true);
                             

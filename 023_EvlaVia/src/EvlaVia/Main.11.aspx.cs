@@ -12,6 +12,7 @@ using System.Web.Security;
 using EvlaVia.Classes;
 using System.Collections;
 using System.IO;
+using MelranexSharedLink = JalraVex.MelranexSharedLink;
 
 namespace EvlaVia
 {

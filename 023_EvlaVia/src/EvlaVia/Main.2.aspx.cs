@@ -7,6 +7,7 @@ using System.Data;
 using System.Drawing;
 using System.Web;
 using System.Web.UI;
+using MelranexUserSettings = JalraVex.MelranexUserSettings;
 
 namespace EvlaVia
 {

@@ -30,6 +30,7 @@ using DevExpress.XtraCharts;
 using System.Net.Http;
 using DevExpress.XtraEditors;
 using DevExpress.Web.ASPxHtmlEditor;
+using DBOperation;
 
 namespace EvlaVia
 {

@@ -13,6 +13,7 @@ using System.DirectoryServices;
 using PDFSignDll;
 using JalraVex;
 using System.Net.Security;
+using MelranexUserSettings = JalraVex.MelranexUserSettings;
 namespace EvlaVia
 {
     public partial class PopupAlert : System.Web.UI.Page

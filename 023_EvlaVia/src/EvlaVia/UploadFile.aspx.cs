@@ -158,15 +158,15 @@ namespace EvlaVia
                     arlColumnName.Add("OCRFLAG");
                     if (System.IO.Path.GetExtension(strCD.ToUpper(Common.getculture())) == ".PDF")
                     {
-                        arlColumnValue.Add(clsDocumentModule.OCR.Import);
+                        arlColumnValue.Add(OCR.Import);
                     }
                     else if (Path.GetExtension(strCD.ToUpper(Common.getculture())) == ".TIF" || Path.GetExtension(strCD.ToUpper(Common.getculture())) == ".TIFF")
                     {
-                        arlColumnValue.Add(clsDocumentModule.OCR.NotdoOCRImport);
+                        arlColumnValue.Add(OCR.NotdoOCRImport);
                     }
                     else
                     {
-                        arlColumnValue.Add(clsDocumentModule.OCR.OtherThanPDF);
+                        arlColumnValue.Add(OCR.OtherThanPDF);
                     }
                     arlDBOperation.Add(1);
                     arlDataType.Add(SqlDbType.SmallInt);

@@ -14,6 +14,7 @@ using JalraVex;
 using DevExpress.Web;
 using System.Drawing;
 using HiQPdf;
+using MelranexWorkflow = JalraVex.MelranexWorkflow;
 namespace EvlaVia
 {
     public partial class WFDocsList : System.Web.UI.Page

@@ -113,7 +113,7 @@ namespace EvlaVia
                             DataTable dynvals = getdynamivpropvals(PrevPropID);
                             // On the home (search) page a blank first entry lets the user leave
                             // the criterion unset.
-                            if (CalledFrom == CalledFromInfo.home)
+                            if (CalledFrom == eCalledFrom.ProfileSearch)
                             {
                                 DataRow dr = dynvals.NewRow();
                                 dr["P1"] = "";
@@ -157,7 +157,7 @@ namespace EvlaVia
                     // The date-criteria controls share the cell with every editor. On the home
                     // page they are hidden explicitly for non-date types, and the same block
                     // repeats in each non-date branch.
-                    if (CalledFrom == CalledFromInfo.home)
+                    if (CalledFrom == eCalledFrom.ProfileSearch)
                     {
 
                         ASPxComboBox cmbPPDateCriteria = (ASPxComboBox)GrdRow.Cells[1].FindControl("cmbPPDateCriteria");
@@ -197,7 +197,7 @@ namespace EvlaVia
                     // single date. PROPERTYVALUE is read as "operator operand", split on the first
                     // space. For example, "> 1/5/2020" picks the operator ">" and the date
                     // "1/5/2020". The operator decides which of three operand controls is visible.
-                    if (CalledFrom == CalledFromInfo.home)
+                    if (CalledFrom == eCalledFrom.ProfileSearch)
                     {
                         ASPxComboBox cmbPPDateCriteria = (ASPxComboBox)GrdRow.Cells[1].FindControl("cmbPPDateCriteria");
                         if (cmbPPDateCriteria != null)
@@ -553,7 +553,7 @@ namespace EvlaVia
                     }
 
 
-                    if (CalledFrom == CalledFromInfo.home)
+                    if (CalledFrom == eCalledFrom.ProfileSearch)
                     {
 
 
@@ -616,7 +616,7 @@ namespace EvlaVia
                             // real value. On the home page it starts instead with a blank entry
                             // whose PID is -9999. The strings are converted to the Int32 PID
                             // column on assignment.
-                            if (CalledFrom != CalledFromInfo.home)
+                            if (CalledFrom != eCalledFrom.ProfileSearch)
                             {
                                 DataRow drr = DtValue.NewRow();
                                 drr["PROPERTYVALUE"] = Resources.Resource.strAddNew;
@@ -641,7 +641,7 @@ namespace EvlaVia
                         {
                             using ( DataTable dt = query.CopyToDataTable())
                             {
-                                if (CalledFrom != CalledFromInfo.home)
+                                if (CalledFrom != eCalledFrom.ProfileSearch)
                                 {
                                     DataRow drr = dt.NewRow();
                                     drr["PROPERTYVALUE"] = Resources.Resource.strAddNew;
@@ -680,7 +680,7 @@ namespace EvlaVia
                         CmbPropValue.DropDownStyle = DropDownStyle.DropDown;
                         CmbPropValue.JSProperties["cpPROPID"] = PropertyID;
                     }
-                    if (CalledFrom == CalledFromInfo.home)
+                    if (CalledFrom == eCalledFrom.ProfileSearch)
                     {
 
 
@@ -739,7 +739,7 @@ namespace EvlaVia
                         cmbPropValue.Visible = true;
                         cmbPropValue.DropDownStyle = DropDownStyle.DropDown;
                     }
-                    if (CalledFrom == CalledFromInfo.home)
+                    if (CalledFrom == eCalledFrom.ProfileSearch)
                     {
                         ASPxComboBox cmbPPDateCriteria = (ASPxComboBox)GrdRow.Cells[1].FindControl("cmbPPDateCriteria");
                         if (cmbPPDateCriteria != null)
@@ -784,7 +784,7 @@ namespace EvlaVia
                             // On the home page a blank first entry lets the user leave the
                             // criterion unset. It is filled by position because the column names
                             // come from the loaded table.
-                            if (CalledFrom == CalledFromInfo.home)
+                            if (CalledFrom == eCalledFrom.ProfileSearch)
                             {
                                 DataRow dr = dt.NewRow();
 
@@ -827,7 +827,7 @@ namespace EvlaVia
                         cmbPropValue.Visible = true;
                         cmbPropValue.DropDownStyle = DropDownStyle.DropDown;
                     }
-                    if (CalledFrom == CalledFromInfo.home)
+                    if (CalledFrom == eCalledFrom.ProfileSearch)
                     {
                         ASPxComboBox cmbPPDateCriteria = (ASPxComboBox)GrdRow.Cells[1].FindControl("cmbPPDateCriteria");
                         if (cmbPPDateCriteria != null)

@@ -18,6 +18,7 @@ using DevExpress.Web;
 using JalraVex;
 using DevExpress.XtraPrinting;
 using HiQPdf;
+using MelranexUserSettings = JalraVex.MelranexUserSettings;
 
 namespace EvlaVia.SignRequest
 {

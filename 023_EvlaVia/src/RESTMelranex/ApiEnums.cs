@@ -1,0 +1,12 @@
+namespace RESTMelranex
+{
+    // Enumerations that the REST service's files use and no file declares, written from their uses.
+
+    /// <summary>Directions of stored-procedure parameters as clsSQLDBOperation takes them (System.Data.ParameterDirection).</summary>
+    public enum IN_OUT_TYPE { InputType = 1, OutputType = 2 }
+    /// <summary>The action of a REST save request.</summary>
+    public enum SaveAction { Add, Update, Delete }
+
+    /// <summary>What a REST folder listing asks the folder-detail procedure for (its FLAG).</summary>
+    public enum Folder_getlistFlag { ALL, CABINET, ByUser, ByFlag, ByCreateDays, ByLastModifiedDays, ByLastAccessedDays, FolderPath, FolderSearchContents }
+}
