@@ -1178,4 +1178,17 @@ Public Module ModMain
     Dim arrSheetExtension As New ArrayList
     Dim arrEmailExtension As New ArrayList
     Dim arrAutoCadExtension As New ArrayList
+    ' Longest name of a file or folder (FILENAME/FOLDERNAME hold 255 characters).
+    Public Const maxFlFldrCharLen As Integer = 255
+
+    ' Hash of a file's content (or of an e-mail's message id) that the duplicate check compares (MD5).
+    Public Function GetHash(ByRef content As Byte()) As Byte()
+        Using md5 As MD5 = MD5.Create()
+            Return md5.ComputeHash(If(content, New Byte() {}))
+        End Using
+    End Function
+    Public Function GetHash(ByRef text As String) As Byte()
+        Dim bytes As Byte() = Encoding.UTF8.GetBytes(If(text, ""))
+        Return GetHash(bytes)
+    End Function
 End Module
