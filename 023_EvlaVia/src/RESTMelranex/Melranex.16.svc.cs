@@ -42,7 +42,6 @@ using WebControl = System.Web.UI.WebControls.WebControl;
 using DevExpress.XtraPrinting;
 using System.Drawing.Imaging;
 using Microsoft.CSharp;
-using Search = EvlaVia.Search;
 using System.Windows;
 
 #endregion USING DIRECTIVES
