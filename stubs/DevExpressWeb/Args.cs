@@ -46,8 +46,8 @@ namespace DevExpress.Web
     public class GridViewEditFormTemplateContainer : Control { }
     public class DataViewItemCommandEventArgs : EventArgs
     {
-        public DataViewItemCommandEventArgs(object item, object source, EventArgs args) { Item = item; CommandSource = source; CommandArgs = args; }
-        public object Item { get; }
+        public DataViewItemCommandEventArgs(DataViewItem item, object source, EventArgs args) { Item = item; CommandSource = source; CommandArgs = args; }
+        public DataViewItem Item { get; }
         public object CommandSource { get; }
         public EventArgs CommandArgs { get; }
     }

@@ -97,7 +97,7 @@ namespace DevExpress.Web
     }
     public class ASPxTabControl : ASPxPageControl { public TabPageCollection Tabs { get { return TabPages; } } }
 
-    public class SplitterPane { public string Name { get; set; } public bool Collapsed { get; set; } public Unit Size { get; set; } public bool Visible { get; set; } = true; public string ContentUrl { get; set; } }
+    public class SplitterPane { public Collection<SplitterPane> Panes { get; } = new Collection<SplitterPane>(); public string Name { get; set; } public bool Collapsed { get; set; } public Unit Size { get; set; } public bool Visible { get; set; } = true; public string ContentUrl { get; set; } }
     public class ASPxSplitter : ASPxWebControl
     {
         public Collection<SplitterPane> Panes { get; } = new Collection<SplitterPane>();

@@ -32,7 +32,8 @@ namespace DevExpress.Web
         public string[] AllowedFileExtensions { get; set; } = new string[0];
         public long MaxFileSize { get; set; }
     }
-    public class MaskSettings { public string Mask { get; set; } public bool IncludeLiterals { get; set; } public string ErrorText { get; set; } }
+    public enum MaskIncludeLiteralsMode { All, None, DecimalSymbol, MaskChars }
+    public class MaskSettings { public string Mask { get; set; } public MaskIncludeLiteralsMode IncludeLiterals { get; set; } public string ErrorText { get; set; } public bool ShowHints { get; set; } public char PromptChar { get; set; } = '_'; }
     public class CalendarProperties { public bool ShowClearButton { get; set; } = true; public bool ShowTodayButton { get; set; } = true; }
 
     /// <summary>Base of the editors and static editors: a value, read-only and caption.</summary>
@@ -208,14 +209,20 @@ namespace DevExpress.Web
         protected override void RemoveItem(int index) { base.RemoveItem(index); for (int k = 0; k < Count; k++) this[k].Index = k; }
     }
 
+    public class ListBoxColumnCollection : Collection<ListBoxColumn>
+    {
+        public ListBoxColumn Add(string fieldName) { var c = new ListBoxColumn(fieldName); Add(c); return c; }
+        public ListBoxColumn Add(string fieldName, string caption) { var c = new ListBoxColumn(fieldName, caption); Add(c); return c; }
+    }
+    public class ListEditItemTemplateContainer : Control, INamingContainer { public ListEditItemTemplateContainer(ListEditItem item) { Item = item; } public ListEditItem Item { get; } }
     public class ListBoxColumn { public ListBoxColumn() { } public ListBoxColumn(string fieldName) { FieldName = fieldName; } public ListBoxColumn(string fieldName, string caption) : this(fieldName) { Caption = caption; } public string FieldName { get; set; } public string Caption { get; set; } public Unit Width { get; set; } public bool Visible { get; set; } = true; }
 
     /// <summary>Base of the list editors: items (given, or made from a bound DataSource by TextField/ValueField).</summary>
-    public class ASPxListEdit : ASPxEdit
+    public class ASPxListEdit : ASPxTextEdit
     {
         public ASPxListEdit() : base(HtmlTextWriterTag.Select) { }
         public ListEditItemCollection Items { get; } = new ListEditItemCollection();
-        public Collection<ListBoxColumn> Columns { get; } = new Collection<ListBoxColumn>();
+        public ListBoxColumnCollection Columns { get; } = new ListBoxColumnCollection();
         public object DataSource { get; set; }
         public string DataSourceID { get; set; }
         public string TextField { get; set; }
@@ -259,7 +266,7 @@ namespace DevExpress.Web
             get { return base.Value; }
             set { base.Value = value is string s && ValueType != null && ValueType != typeof(string) && s.Length > 0 ? Convert.ChangeType(s, ValueType, CultureInfo.InvariantCulture) : value; }
         }
-        public string Text { get { var i = SelectedItem; return i == null ? Convert.ToString(Value) : i.Text; } set { var i = Items.FindByText(value); Value = i == null ? value : i.Value; } }
+        public override string Text { get { var i = SelectedItem; return i == null ? Convert.ToString(Value) : i.Text; } set { var i = Items.FindByText(value); Value = i == null ? value : i.Value; } }
 
         protected override void SetPostedText(string text)
         {

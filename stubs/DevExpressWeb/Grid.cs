@@ -49,6 +49,7 @@ namespace DevExpress.Web
     }
     public class GridViewDataTextColumn : GridViewDataColumn
     {
+        public EditPropertiesBase PropertiesTextEdit { get { return PropertiesEdit; } }
         public GridViewDataTextColumn() { }
         public GridViewDataTextColumn(string fieldName) : base(fieldName) { }
         public GridViewDataTextColumn(string fieldName, string caption) : base(fieldName, caption) { }
@@ -56,7 +57,8 @@ namespace DevExpress.Web
     public class GridViewDataDateColumn : GridViewDataColumn { public GridViewDataDateColumn() { } public GridViewDataDateColumn(string f) : base(f) { } public EditPropertiesBase PropertiesDateEdit { get { return PropertiesEdit; } } }
     public class GridViewDataComboBoxColumn : GridViewDataColumn { public GridViewDataComboBoxColumn() { } public GridViewDataComboBoxColumn(string f) : base(f) { } public EditPropertiesBase PropertiesComboBox { get { return PropertiesEdit; } } }
     public class GridViewDataImageColumn : GridViewDataColumn { public GridViewDataImageColumn() { } public GridViewDataImageColumn(string f) : base(f) { } }
-    public class GridViewCommandColumn : GridViewColumn { public bool ShowSelectCheckbox { get; set; } }
+    public enum GridCommandButtonRenderMode { Default, Link, Image, Button }
+    public class GridViewCommandColumn : GridViewColumn { public bool ShowSelectCheckbox { get; set; } public GridCommandButtonRenderMode ButtonRenderMode { get; set; } }
     public enum GridViewEditingMode { Inline, EditForm, EditFormAndDisplayRow, PopupEditForm, Batch }
     public enum GridViewBatchEditMode { Cell, Row }
     
@@ -224,7 +226,7 @@ namespace DevExpress.Web
         public void StartEdit(int visibleIndex) { EditingRowVisibleIndex = visibleIndex; }
         public void CancelEdit() { EditingRowVisibleIndex = -1; }
         public void UpdateEdit() { EditingRowVisibleIndex = -1; }
-        public void ScrollToVisibleIndexOnClient(int visibleIndex) { FocusedRowIndex = visibleIndex; }
+        public int ScrollToVisibleIndexOnClient { get; set; } = -1;
 
         public override void DataBind()
         {

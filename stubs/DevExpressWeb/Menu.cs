@@ -28,6 +28,12 @@ namespace DevExpress.Web
         public ItemImageProperties Image { get; } = new ItemImageProperties();
         public MenuItemCollection Items { get; }
         public MenuItem Parent { get; internal set; }
+        public ITemplate Template { get; set; }
+        public bool EnableScrolling { get; set; }
+        public AppearanceStyle ItemStyle { get; } = new AppearanceStyle();
+        internal Control TemplateContainer;
+        /// <summary>A control of the item's template (instantiated when the menu creates its child controls).</summary>
+        public Control FindControl(string id) { return TemplateContainer?.FindControl(id); }
         public int Index { get { return Parent == null ? -1 : Parent.Items.IndexOf(this); } }
     }
 
@@ -70,6 +76,28 @@ namespace DevExpress.Web
             var item = Items.FindByName(eventArgument);
             if (item != null) ItemClick?.Invoke(this, new MenuItemEventArgs(item));
         }
+        protected override void CreateChildControls()
+        {
+            base.CreateChildControls();
+            int n = 0;
+            Action<MenuItemCollection> make = null;
+            make = items =>
+            {
+                foreach (var i in items)
+                {
+                    if (i.Template != null && i.TemplateContainer == null)
+                    {
+                        var c = new MenuItemTemplateContainer(i) { ID = "ITC" + n++ };
+                        i.Template.InstantiateIn(c);
+                        Controls.Add(c);
+                        i.TemplateContainer = c;
+                    }
+                    make(i.Items);
+                }
+            };
+            make(Items);
+        }
+        protected override void OnInit(EventArgs e) { base.OnInit(e); EnsureChildControls(); }
         protected override void RenderContents(HtmlTextWriter writer) { RenderItems(writer, Items); }
         void RenderItems(HtmlTextWriter w, MenuItemCollection items)
         {
@@ -79,6 +107,7 @@ namespace DevExpress.Web
                 if (!i.Visible) continue;
                 w.AddAttribute("data-item-name", i.Name ?? "");
                 w.RenderBeginTag(HtmlTextWriterTag.Li);
+                if (i.TemplateContainer != null) { i.TemplateContainer.RenderControl(w); w.RenderEndTag(); continue; }
                 w.AddAttribute(HtmlTextWriterAttribute.Href, !string.IsNullOrEmpty(i.NavigateUrl) ? i.NavigateUrl : Page.ClientScript.GetPostBackClientHyperlink(this, i.Name ?? ""));
                 w.RenderBeginTag(HtmlTextWriterTag.A);
                 w.WriteEncodedText(i.Text ?? i.Name ?? "");
@@ -89,6 +118,7 @@ namespace DevExpress.Web
             w.RenderEndTag();
         }
     }
+    public class MenuItemTemplateContainer : Control, INamingContainer { public MenuItemTemplateContainer(MenuItem item) { Item = item; } public MenuItem Item { get; } }
     public class ASPxMenu : ASPxMenuBase { }
     public class ASPxPopupMenu : ASPxMenuBase { public string PopupElementID { get; set; } }
 }

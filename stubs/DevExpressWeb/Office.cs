@@ -6,6 +6,7 @@ using System.Collections.Generic;
 using System.Web.UI;
 using DevExpress.Web;
 
+
 namespace DevExpress.Web.Office
 {
     public class DocumentSavingEventArgs : EventArgs
@@ -14,7 +15,7 @@ namespace DevExpress.Web.Office
         public string DocumentID { get; }
         public bool Handled { get; set; }
     }
-    public delegate void DocumentSavingEventHandler(object sender, DocumentSavingEventArgs e);
+    public delegate void DocumentSavingEventHandler(IDocumentInfo documentInfo, DocumentSavingEventArgs e);
     public static class DocumentManager
     {
         static readonly HashSet<string> open = new HashSet<string>();
@@ -23,43 +24,79 @@ namespace DevExpress.Web.Office
         public static void CloseDocument(string documentId) { lock (open) open.Remove(documentId); }
         public static void CloseAllDocuments() { lock (open) open.Clear(); }
         public static bool IsOpen(string documentId) { lock (open) return open.Contains(documentId); }
-        internal static void RaiseAutoSaving(string id) { AutoSaving?.Invoke(null, new DocumentSavingEventArgs(id)); }
+        internal static void RaiseAutoSaving(IDocumentInfo doc) { AutoSaving?.Invoke(doc, new DocumentSavingEventArgs(doc.DocumentId)); }
     }
 }
 
 namespace DevExpress.Web.ASPxSpreadsheet
 {
+    /// <summary>The spreadsheet editor: the opened document's bytes are kept; Save hands them to the auto-saving handler.</summary>
     public class ASPxSpreadsheet : ASPxWebControl
     {
-        public void Open(string documentId, Func<byte[]> content) { Office.DocumentManager.Opened(documentId); }
+        public byte[] Content { get; private set; }
+        public object DocumentFormat { get; private set; }
         public string DocumentId { get; set; }
+        public string WorkDirectory { get; set; }
+        public DevExpress.Spreadsheet.Workbook Document { get; } = new DevExpress.Spreadsheet.Workbook();
+        public void Open(string documentId, object format, Func<byte[]> content) { DocumentId = documentId; DocumentFormat = format; Content = content(); Office.DocumentManager.Opened(documentId); }
+        public void New() { Content = null; }
+        public void Save() { Office.DocumentManager.RaiseAutoSaving(new Office.SpreadsheetDocumentInfo { DocumentId = DocumentId, Modified = true, Content = Content }); }
+        public byte[] SaveCopy(object format) { return Content; }
     }
 }
 
 namespace DevExpress.Web.ASPxRichEdit
 {
     public class RichEditClientSideEvents : ClientSideEvents { }
+    public class RichEditSettings { }
+    /// <summary>The rich-text editor: the opened document's bytes are kept; Save hands them to the auto-saving handler.</summary>
     public class ASPxRichEdit : ASPxWebControl
     {
-        public void Open(string documentId, Func<byte[]> content) { Office.DocumentManager.Opened(documentId); }
+        public new RichEditClientSideEvents ClientSideEvents { get; } = new RichEditClientSideEvents();
+        public byte[] Content { get; private set; }
+        public object DocumentFormat { get; private set; }
         public string DocumentId { get; set; }
+        public string WorkDirectory { get; set; }
+        public RichEditSettings Settings { get; } = new RichEditSettings();
+        public void Open(string documentId, object format, Func<byte[]> content) { DocumentId = documentId; DocumentFormat = format; Content = content(); Office.DocumentManager.Opened(documentId); }
+        public void New() { Content = null; }
+        public void Save() { Office.DocumentManager.RaiseAutoSaving(new Office.RichEditDocumentInfo { DocumentId = DocumentId, Modified = true, Content = Content }); }
+        public byte[] SaveCopy(object format) { return Content; }
     }
 }
 
 namespace DevExpress.Web.ASPxHtmlEditor
 {
     public enum HtmlEditorImportFormat { Rtf, Docx, Mht, Odt, Txt, Doc, Html }
+    public class HtmlEditorImageUploadSettings { public string UploadImageFolder { get; set; } }
+    public class HtmlEditorInsertImageDialogSettings { public HtmlEditorImageUploadSettings SettingsImageUpload { get; } = new HtmlEditorImageUploadSettings(); }
+    public class HtmlEditorDialogSettings { public HtmlEditorInsertImageDialogSettings InsertImageDialog { get; } = new HtmlEditorInsertImageDialogSettings(); }
     public class ASPxHtmlEditor : ASPxWebControl
     {
         public string Html { get; set; }
+        public HtmlEditorDialogSettings SettingsDialogs { get; } = new HtmlEditorDialogSettings();
+        public List<MenuItem> ContextMenuItems { get; } = new List<MenuItem>();
+        public HtmlEditorImageUploadSettings SettingsImageUpload { get; } = new HtmlEditorImageUploadSettings();
     }
 }
 
 namespace DevExpress.Web.ASPxScheduler
 {
-    public class ASPxScheduler : ASPxWebControl { }
-    public class PopupMenuShowingEventArgs : EventArgs { }
-    public class AppointmentFormEventArgs : EventArgs { }
+    public class AppointmentLabel { public System.Drawing.Color Color { get; set; } public string DisplayName { get; set; } }
+    public class AppointmentStorage { public System.Collections.Generic.List<AppointmentLabel> Labels { get; } = new System.Collections.Generic.List<AppointmentLabel> { new AppointmentLabel(), new AppointmentLabel(), new AppointmentLabel(), new AppointmentLabel(), new AppointmentLabel(), new AppointmentLabel() }; }
+    public class SchedulerStorage { public AppointmentStorage Appointments { get; } = new AppointmentStorage(); }
+    public class TimeIntervalSettings { public bool AllDay { get; set; } }
+    /// <summary>The calendar: appointments bound from a data source; its popup menus are plain menus.</summary>
+    public class ASPxScheduler : ASPxWebControl
+    {
+        public SchedulerStorage Storage { get; } = new SchedulerStorage();
+        public TimeIntervalSettings LimitInterval { get; } = new TimeIntervalSettings();
+        public object AppointmentDataSource { get; set; }
+        public string AppointmentDataMember { get; set; }
+    }
+    public class SchedulerPopupMenu : ASPxPopupMenu { public DevExpress.XtraScheduler.SchedulerMenuItemId Id { get; set; } }
+    public class PopupMenuShowingEventArgs : EventArgs { public PopupMenuShowingEventArgs(SchedulerPopupMenu menu) { Menu = menu; } public SchedulerPopupMenu Menu { get; } }
+    public class AppointmentFormEventArgs : EventArgs { public bool Cancel { get; set; } public DevExpress.XtraScheduler.Appointment Appointment { get; set; } }
 }
 
 namespace DevExpress.XtraReports.Web
@@ -79,11 +116,21 @@ namespace DevExpress.Web.Office
         string DocumentId { get; }
         bool Modified { get; }
     }
-    public class RichEditDocumentInfo : IDocumentInfo { public string DocumentId { get; set; } public bool Modified { get; set; } }
-    public class SpreadsheetDocumentInfo : IDocumentInfo { public string DocumentId { get; set; } public bool Modified { get; set; } }
+    /// <summary>An open document of the rich-text or spreadsheet editor: its id, whether it changed, its content.</summary>
+    public class OfficeDocumentInfo : IDocumentInfo
+    {
+        public string DocumentId { get; set; }
+        public bool Modified { get; set; }
+        public byte[] Content { get; set; }
+        public object DocumentFormat { get; set; }
+        public void SaveCopy(System.IO.Stream stream, object format) { if (Content != null) stream.Write(Content, 0, Content.Length); }
+    }
+    public class RichEditDocumentInfo : OfficeDocumentInfo { }
+    public class SpreadsheetDocumentInfo : OfficeDocumentInfo { }
 }
 
 namespace DevExpress.XtraScheduler
 {
     public enum SchedulerMenuItemId { DefaultMenu, AppointmentMenu, RulerMenu, AppointmentDragMenu }
+    public class Appointment { public string Subject { get; set; } public System.DateTime Start { get; set; } public System.DateTime End { get; set; } public object Id { get; set; } }
 }

@@ -21,6 +21,10 @@ namespace DevExpress.Web.ASPxTreeList
         public bool HasChildren { get; set; }
         public TreeListNode ParentNode { get; internal set; }
         public List<TreeListNode> ChildNodes { get; } = new List<TreeListNode>();
+        internal ASPxTreeList Owner;
+        public int Level { get { int l = 0; for (var p = ParentNode; p != null; p = p.ParentNode) l++; return l + 1; } }
+        /// <summary>Makes this the tree's focused node.</summary>
+        public void Focus() { if (Owner != null) Owner.FocusNode(this); }
         public object this[string field] { get { object v; return values.TryGetValue(field, out v) ? v : null; } set { values[field] = value; } }
         public object GetValue(string field) { return this[field]; }
         public void SetValue(string field, object value) { this[field] = value; }
@@ -78,6 +82,8 @@ namespace DevExpress.Web.ASPxTreeList
         public object CellValue { get { return Node?[Column?.FieldName ?? ""]; } }
         public object GetValue(string field) { return Node?[field]; }
     }
+    public class TreeListSettings { public bool ShowRoot { get; set; } = true; public bool ShowColumnHeaders { get; set; } = true; }
+    public class TreeListStyles { public AppearanceStyle Indent { get; } = new AppearanceStyle(); public AppearanceStyle IndentWithButton { get; } = new AppearanceStyle(); }
     public class TreeListDataColumn { public string FieldName { get; set; } public string Caption { get; set; } public bool Visible { get; set; } = true; }
 
     public delegate void TreeListVirtualModeCreateChildrenEventHandler(object sender, TreeListVirtualModeCreateChildrenEventArgs e);
@@ -110,7 +116,12 @@ namespace DevExpress.Web.ASPxTreeList
         public void ExpandAll() { foreach (var n in all.Values) n.Expanded = true; }
         public void CollapseAll() { foreach (var n in all.Values) n.Expanded = false; }
         public List<TreeListNode> GetSelectedNodes() { var l = new List<TreeListNode>(); foreach (var n in all.Values) if (n.Selected) l.Add(n); return l; }
-        public IEnumerable<TreeListNode> Nodes { get { return roots; } }
+        public List<TreeListNode> Nodes { get { return roots; } }
+        public TreeListNode RootNode { get { var r = new TreeListNode(null); r.ChildNodes.AddRange(roots); return r; } }
+        public TreeListSettings Settings { get; } = new TreeListSettings();
+        public TreeListStyles Styles { get; } = new TreeListStyles();
+        public void ClearNodes() { roots.Clear(); all.Clear(); }
+        internal void FocusNode(TreeListNode n) { FocusedNode = n; }
 
         List<TreeListNode> CreateChildren(object parentObject, TreeListNode parent, int depth)
         {
@@ -123,7 +134,7 @@ namespace DevExpress.Web.ASPxTreeList
             {
                 var c = new TreeListVirtualModeNodeCreatingEventArgs(child);
                 VirtualModeNodeCreating?.Invoke(this, c);
-                var node = new TreeListNode(Convert.ToString(c.NodeKeyValue)) { DataItem = child, ParentNode = parent, HasChildren = !c.IsLeaf };
+                var node = new TreeListNode(Convert.ToString(c.NodeKeyValue)) { DataItem = child, ParentNode = parent, HasChildren = !c.IsLeaf, Owner = this };
                 foreach (var kv in c.values) node[kv.Key] = kv.Value;
                 all[node.Key] = node;
                 VirtualModeNodeCreated?.Invoke(this, new TreeListVirtualNodeEventArgs(node, child));

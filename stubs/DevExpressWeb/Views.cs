@@ -86,7 +86,8 @@ namespace DevExpress.Web
         public int DataItemIndex { get { return Item.VisibleIndex; } }
         public int DisplayIndex { get { return Item.VisibleIndex; } }
     }
-    public class DataViewPagerSettings { public int ItemsPerPage { get; set; } = 20; public bool Visible { get; set; } = true; }
+    public class PagerButtonSettings { public bool Visible { get; set; } }
+    public class DataViewPagerSettings { public int ItemsPerPage { get; set; } = 20; public bool Visible { get; set; } = true; public PagerButtonSettings AllButton { get; } = new PagerButtonSettings(); }
     /// <summary>Items made from a DataSource and shown through ItemTemplate.</summary>
     public class ASPxDataView : ASPxWebControl
     {
@@ -97,6 +98,7 @@ namespace DevExpress.Web
         public List<DataViewItem> VisibleItems { get { return Items; } }
         public int PageIndex { get; set; }
         public string EmptyDataText { get; set; }
+        public AppearanceStyle ItemStyle { get; } = new AppearanceStyle();
         public DataViewPagerSettings PagerSettings { get; } = new DataViewPagerSettings();
         public event EventHandler<DataViewItemCommandEventArgs> ItemCommand;
         public override void DataBind()

@@ -21,7 +21,7 @@ namespace PDFSignDll
         public static implicit operator BasicSignatureLocation(Enum value) { return new BasicSignatureLocation(value.ToString()); }
         public override string ToString() { return name ?? "BottomRight"; }
     }
-    public enum SignatureImageType { Right, Left, Image_Scale_Text, Image_Only, Text_Only }
+    public enum SignatureImageType { Right, Left, Image, Image_Scale_Text, Image_Only, Text_Only }
     public class DocumentProperties { public int NumberOfPages { get; internal set; } }
 
     public class PDFSign : IDisposable

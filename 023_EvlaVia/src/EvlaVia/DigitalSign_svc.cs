@@ -11,6 +11,7 @@ using System.Drawing.Drawing2D;
 using System.Globalization;
 using System.IO;
 using System.Security.Cryptography.X509Certificates;
+using PDFSignDll;
 
 
 namespace EvlaVia

@@ -59,7 +59,7 @@ namespace EvlaVia
             DevExpress.Web.Office.DocumentManager.AutoSaving += DocumentManager_AutoSaving;
 
             DevExpress.Web.ASPxWebControl.BackwardCompatibility.DataControlAllowReadUnlistedFieldsFromClientApiDefaultValue = true;
-            JalraVex.Main.Application_Start();
+            EvlaVia.Main.Application_Start();
         }
 
         protected void DeleteFolder(string dirName, bool DonotDelete)
@@ -128,7 +128,7 @@ namespace EvlaVia
         protected void Session_End(Object sender, EventArgs e)
         {
             Common.RaiseSessionKillEvent(Session.SessionID);
-            JalraVex.Main.LogOut_Session(Session.SessionID);
+            EvlaVia.Main.LogOut_Session(Session.SessionID);
         }
 
         protected void Application_End(Object sender, EventArgs e)

@@ -30,6 +30,7 @@ using System.Net.NetworkInformation;
 using System.Runtime.InteropServices.ComTypes;
 using DevExpress.XtraRichEdit.Model;
 using JalraVex;
+using PDFSignDll;
 
 
 

@@ -12,6 +12,7 @@ using DevExpress.Web;
 using DevExpress.XtraReports.UI;
 using System.IO;
 using System.Security.Cryptography.X509Certificates;
+using PDFSignDll;
 
 
 namespace EvlaVia
