@@ -192,7 +192,7 @@ namespace EvlaVia
                 // The audit entry is recorded against the first 10 characters of the version ID,
                 // which is the length of a file ID. This assumes version IDs are at least 10
                 // characters long; a shorter ID makes Substring throw.
-                Common.AddEvent(VersionFileID.Substring(0, 10), AuditEvent.Delete, string.Format(EvlaVia.Resources.Resource.AuditRemarks_VerDelete, verno), AuditAccess.Access, 2);
+                Common.AddEvent(VersionFileID.Substring(0, 10), AuditEvent.Delete, string.Format(Resources.Resource.AuditRemarks_VerDelete, verno), AuditAccess.Access, 2);
             }
             catch (Exception ex)
             {

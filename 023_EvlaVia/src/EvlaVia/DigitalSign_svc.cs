@@ -12,6 +12,7 @@ using System.Globalization;
 using System.IO;
 using System.Security.Cryptography.X509Certificates;
 using PDFSignDll;
+using TextAlign = PDFSignDll.TextAlign;
 
 
 namespace EvlaVia
@@ -71,7 +72,7 @@ namespace EvlaVia
                     foreach (Signature_Data signobj in ListSignObjects)
                     {
                         //Add any text in image
-                        Svg.SvgDocument svgDocument = Svg.SvgDocument.Open(new MemoryStream(signobj.Image));
+                        Svg.SvgDocument svgDocument = Svg.SvgDocument.Open<Svg.SvgDocument>(new MemoryStream(signobj.Image));
                         Bitmap bmp = svgDocument.Draw();
                         ImageConverter converter1 = new ImageConverter();
                         Bitmap img = new Bitmap(new MemoryStream((byte[])(converter1.ConvertTo(bmp, typeof(byte[])))));

@@ -78,7 +78,7 @@ namespace EvlaVia
                 ip = null;
             byte[] final = Convert.FromBase64String(arr[2].ToString().Replace("data:image/png;base64,", ""));
             byte[] ifinal = Convert.FromBase64String(arr[3].ToString().Replace("data:image/png;base64,", ""));
-            bool imageArray;
+            int imageArray;
             DBOperation.clsSQLDBOperation aDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
             aDB.OpenConnection();
             ArrayList param_name = new ArrayList();

@@ -13,6 +13,7 @@ using DevExpress.XtraReports.UI;
 using System.IO;
 using System.Security.Cryptography.X509Certificates;
 using PDFSignDll;
+using TextAlign = PDFSignDll.TextAlign;
 
 
 namespace EvlaVia

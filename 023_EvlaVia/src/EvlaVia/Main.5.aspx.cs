@@ -147,7 +147,7 @@ namespace EvlaVia
                 }
                 else
                 {
-                    int nCurrentStep = new WFInstance(Convert.ToInt16(InstanceID)).CurrentStep;
+                    string nCurrentStep = new WFInstance(Convert.ToInt16(InstanceID)).CurrentStep;
                     WFSteps o_WFSteps = new WFSteps(nCurrentStep);
                     if (o_WFSteps.PREVENTDELEGATE)
                     {

@@ -11,6 +11,7 @@ namespace EvlaVia
         public enum eCalledFrom
         {
             ProfileSearch = 0,
+            Scanning = 0,
             others = 1,
         }
 

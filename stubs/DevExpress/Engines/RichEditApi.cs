@@ -179,8 +179,8 @@ namespace DevExpress.XtraRichEdit.API.Native
         public SectionPage Page { get; } = new SectionPage();
         public bool DifferentFirstPage { get; set; }
         public bool HasFooter(HeaderFooterType type) { return parts.ContainsKey("F" + type); }
-        public SubDocument BeginUpdateFooter(HeaderFooterType type) { return Part("F" + type); }
-        public SubDocument BeginUpdateHeader(HeaderFooterType type) { return Part("H" + type); }
+        public SubDocument BeginUpdateFooter(HeaderFooterType type = HeaderFooterType.Primary) { return Part("F" + type); }
+        public SubDocument BeginUpdateHeader(HeaderFooterType type = HeaderFooterType.Primary) { return Part("H" + type); }
         public void EndUpdateFooter(SubDocument document) { }
         public void EndUpdateHeader(SubDocument document) { }
         SubDocument Part(string key) { if (!parts.TryGetValue(key, out var d)) parts[key] = d = new SubDocument(); return d; }

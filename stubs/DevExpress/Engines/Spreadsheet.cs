@@ -129,6 +129,7 @@ namespace DevExpress.Spreadsheet
         }
 
         public void ExportToPdf(string fileName) { FileWriters.Pdf(fileName, SheetFiles.Rows(Worksheets.ActiveWorksheet).Select(r => string.Join("\t", r))); }
+        public void ExportToPdf(System.IO.Stream stream) { FileWriters.Pdf(stream, SheetFiles.Rows(Worksheets.ActiveWorksheet).Select(r => string.Join("\t", r))); }
         public void Dispose() { }
     }
 
