@@ -143,6 +143,10 @@ Public Enum WFCompletion_Cancel_Type
     NoAction = 2
     IndexMatch = 3
     DigitalSign = 4
+    ' The web client's names of an instance completed or cancelled by a user.
+    COMPLETED = Manual
+    CANCELLED = Manual
+    Workflow_Cancelled = Manual
 End Enum
 
 Public Enum WFTriggerType
@@ -172,6 +176,11 @@ Public Enum WFAssignType
     CompletedWF = 4
     CancelledWF = 5
     Digitalsign = 6
+    ' The web client's names: a step sent on by hand, on time-out without action, on an index match.
+    Manual = Byuser
+    SENDMANUAL = Byuser
+    Automatic_Time = Auto_NoAction
+    Automatic_Index = Auto_IndexMatch
 End Enum
 Public Enum WFFrequencyType
     Immediate
@@ -256,6 +265,11 @@ Public Enum RequestDataListFormat
     OnlyExpired
     EditFormat
     RequestedDocuments
+    ' The web client's names of the request-link listings (requested = the active links, pending = the expired).
+    Active = AllListing
+    Requested = AllListing
+    Expired = OnlyExpired
+    Pending = OnlyExpired
 End Enum
 
 Public Enum PolicyType
@@ -304,6 +318,11 @@ Public Enum TransOccursWhen
     ''' </summary>
     <ComponentModel.Description("Any {n} participants perform this action")>
     XParticipants
+    ' The web client's names: a transition that participants perform by hand, any/all/any n of them.
+    <ComponentModel.Browsable(False)> Manual = AnyParticipant
+    <ComponentModel.Browsable(False)> Any = AnyParticipant
+    <ComponentModel.Browsable(False)> All = AllParticipants
+    <ComponentModel.Browsable(False)> AnyNumber = XParticipants
 End Enum
 
 #End Region

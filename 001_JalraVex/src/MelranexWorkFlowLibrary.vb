@@ -9,6 +9,9 @@ End Enum
 Public Enum FlagOperation
     AssignFlag
     ClearFlag
+    ' The web client's names.
+    Assign = AssignFlag
+    Clear = ClearFlag
 End Enum
 ''' <summary>
 ''' The square brackets only escape the identifier and leave the name unchanged. NoActionTaken is 0,

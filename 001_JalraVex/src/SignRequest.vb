@@ -174,6 +174,10 @@ Public Enum DataListFormat
     ''' </summary>
     EditFormat
     SharedDocuments
+    ' The web client's names of the listings: the active ones, the expired ones, and completed sign requests.
+    Active = AllListing
+    Expired = OnlyExpired
+    Completed = AllListing
 End Enum
 Public Interface IDataExport
     Property JOBID() As Integer
