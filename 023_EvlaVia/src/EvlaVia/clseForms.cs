@@ -1103,7 +1103,7 @@ namespace EvlaVia
                             Shape doc = docShape[j];
                             if (doc.TextBox != null)
                             {
-                                DocumentRange[] ranges2 = doc.TextBox.Document.FindAll(s, SearchOptions.CaseSensitive);
+                                DocumentRange[] ranges2 = doc.TextBox.Document.FindAll(s, DevExpress.XtraRichEdit.API.Native.SearchOptions.CaseSensitive);
                                 if (ranges2.Length != 0)
                                 {
                                     for (int i1 = 0; i1 <= ranges2.Length - 1; i1++)
@@ -1116,13 +1116,13 @@ namespace EvlaVia
                         }
                         
                         DocumentRange[] ranges = null;
-                        ranges = server.Document.FindAll(s, SearchOptions.CaseSensitive);
+                        ranges = server.Document.FindAll(s, DevExpress.XtraRichEdit.API.Native.SearchOptions.CaseSensitive);
                         SubDocument subDoc = server.Document.Sections[0].BeginUpdateHeader();
 
-                        DocumentRange[] imagesHeader = subDoc.FindAll(s, SearchOptions.CaseSensitive);
+                        DocumentRange[] imagesHeader = subDoc.FindAll(s, DevExpress.XtraRichEdit.API.Native.SearchOptions.CaseSensitive);
 
                         SubDocument subDocFooter = server.Document.Sections[0].BeginUpdateFooter();
-                        DocumentRange[] imagesFooter = subDocFooter.FindAll(s, SearchOptions.CaseSensitive);
+                        DocumentRange[] imagesFooter = subDocFooter.FindAll(s, DevExpress.XtraRichEdit.API.Native.SearchOptions.CaseSensitive);
 
                         if (dtControl.Rows[i]["CONTROL"].ToString() == "Signature")
                         {
@@ -2296,7 +2296,7 @@ namespace EvlaVia
                         p1 = p1.Substring(0, p1.LastIndexOf('.'));
                     }
                     richEditControl1.BeginUpdate();
-                    foreach (DocumentRange range in richEditControl1.Document.FindAll(s1, SearchOptions.CaseSensitive))
+                    foreach (DocumentRange range in richEditControl1.Document.FindAll(s1, DevExpress.XtraRichEdit.API.Native.SearchOptions.CaseSensitive))
                     {
                         richEditControl1.Document.InsertText(range.Start, p1);
                         richEditControl1.Document.Delete(range);
@@ -2387,7 +2387,7 @@ namespace EvlaVia
                         p1 = p1.Replace("&apos;", "'");
                     }
                     richEditControl1.BeginUpdate();
-                    foreach (DocumentRange range in richEditControl1.Document.FindAll(s1, SearchOptions.CaseSensitive))
+                    foreach (DocumentRange range in richEditControl1.Document.FindAll(s1, DevExpress.XtraRichEdit.API.Native.SearchOptions.CaseSensitive))
                     {
                         richEditControl1.Document.InsertText(range.Start, p1);
                         richEditControl1.Document.Delete(range);
@@ -2553,9 +2553,9 @@ namespace EvlaVia
                 for (int i = 0; i < dt.Rows.Count; i++)
                 {
                     docServer.BeginUpdate();
-                    DevExpress.XtraRichEdit.API.Native.DocumentRange[] ranges = docServer.Document.FindAll("{{" + dt.Rows[i]["FORMAT"]?.ToString() + "}}", SearchOptions.CaseSensitive);
-                    DevExpress.XtraRichEdit.API.Native.DocumentRange[] imagesHeader = docServer.Document.Sections[0].BeginUpdateHeader().FindAll("{{" + dt.Rows[i]["FORMAT"]?.ToString() + "}}", SearchOptions.CaseSensitive);
-                    DevExpress.XtraRichEdit.API.Native.DocumentRange[] imagesFooter = docServer.Document.Sections[0].BeginUpdateFooter().FindAll("{{" + dt.Rows[i]["FORMAT"]?.ToString() + "}}", SearchOptions.CaseSensitive);
+                    DevExpress.XtraRichEdit.API.Native.DocumentRange[] ranges = docServer.Document.FindAll("{{" + dt.Rows[i]["FORMAT"]?.ToString() + "}}", DevExpress.XtraRichEdit.API.Native.SearchOptions.CaseSensitive);
+                    DevExpress.XtraRichEdit.API.Native.DocumentRange[] imagesHeader = docServer.Document.Sections[0].BeginUpdateHeader().FindAll("{{" + dt.Rows[i]["FORMAT"]?.ToString() + "}}", DevExpress.XtraRichEdit.API.Native.SearchOptions.CaseSensitive);
+                    DevExpress.XtraRichEdit.API.Native.DocumentRange[] imagesFooter = docServer.Document.Sections[0].BeginUpdateFooter().FindAll("{{" + dt.Rows[i]["FORMAT"]?.ToString() + "}}", DevExpress.XtraRichEdit.API.Native.SearchOptions.CaseSensitive);
 
                     foreach (DevExpress.XtraRichEdit.API.Native.DocumentRange range in ranges)
                     {

@@ -70,5 +70,5 @@ namespace DevExpress.XtraPrinting
 
 namespace DevExpress.Pdf
 {
-    public class PdfGraphics : System.IDisposable { public void Dispose() { } }
+    public partial class PdfGraphics : System.IDisposable { public void Dispose() { } }
 }

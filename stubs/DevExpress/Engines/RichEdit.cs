@@ -250,7 +250,7 @@ namespace DevExpress.XtraRichEdit
         public void ShowPrintPreview() { XtraPrinting.TextPrint.Preview(Text, FindForm()); }
     }
 
-    public class RichEditDocumentServer : IDisposable
+    public partial class RichEditDocumentServer : IDisposable
     {
         readonly DocumentStore store = new DocumentStore();
         string text = "", rtf;

@@ -102,7 +102,7 @@ namespace DevExpress.XtraRichEdit.API.Native
         IEnumerator IEnumerable.GetEnumerator() { return items.GetEnumerator(); }
     }
 
-    public class SubDocument
+    public partial class SubDocument
     {
         readonly Func<string> getText; readonly Action<string> setText;
 
@@ -193,7 +193,7 @@ namespace DevExpress.XtraRichEdit.API.Native
         public object this[string name] { get { return items.TryGetValue(name, out var v) ? v : null; } set { items[name] = value; } }
     }
 
-    public class Document : SubDocument
+    public partial class Document : SubDocument
     {
         readonly Func<string> getRtf; readonly Action<string> setRtf;
         readonly Func<int> getCaret; readonly Action<int> setCaret; readonly Func<int> getSelLength; readonly Action<int, int> select;

@@ -20,9 +20,9 @@ namespace DevExpress.Spreadsheet
     }
     public delegate void SpreadsheetInvalidFormatExceptionEventHandler(object sender, SpreadsheetInvalidFormatExceptionEventArgs e);
 
-    public class SearchOptions { public bool MatchCase { get; set; } public bool MatchEntireCellContents { get; set; } }
+    public partial class SearchOptions { public bool MatchCase { get; set; } public bool MatchEntireCellContents { get; set; } }
 
-    public class CellRange
+    public partial class CellRange
     {
         internal readonly Worksheet Sheet; internal readonly int Row, Column;
         internal CellRange(Worksheet sheet, int row, int column) { Sheet = sheet; Row = row; Column = column; }
@@ -85,7 +85,7 @@ namespace DevExpress.Spreadsheet
 
     // Loads the cells of xlsx/xlsm (first-level XML parts) and csv; other formats keep their bytes only, and an unchanged
     // workbook is saved back as the bytes it was loaded from.
-    public class Workbook : IDisposable
+    public partial class Workbook : IDisposable
     {
         byte[] origBytes; DocumentFormat origFormat; int version, origVersion = -1;
 
