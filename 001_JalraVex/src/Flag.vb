@@ -79,7 +79,7 @@ Public Class Flag
     ''' The six lists are parallel: entry i of each list describes parameter i. Every block must add
     ''' exactly one item to each list, in the same order, or the parameters shift.
     ''' </summary>
-    Public Function Assign_Clear_Flag(ByVal operation As FlagOperation, ByVal FileFolderID As String, ByVal UserID As String, ByVal VerNote As String, ByVal aFlagID As Integer) As Boolean
+    Public Function Assign_Clear_Flag(ByVal operation As FlagOperation, ByVal FileFolderID As String, ByVal UserID As String, Optional ByVal VerNote As String = "", Optional ByVal aFlagID As Integer = 0) As Boolean
         Dim arrParam As New System.Collections.ArrayList
         Dim arrValue As New System.Collections.ArrayList
         Dim arrType As New System.Collections.ArrayList

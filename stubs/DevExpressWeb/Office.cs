@@ -48,7 +48,8 @@ namespace DevExpress.Web.ASPxSpreadsheet
 namespace DevExpress.Web.ASPxRichEdit
 {
     public class RichEditClientSideEvents : ClientSideEvents { }
-    public class RichEditSettings { }
+    public class RichEditBehaviorSettings { public DevExpress.XtraRichEdit.DocumentCapability FullScreen { get; set; } }
+    public class RichEditSettings { public RichEditBehaviorSettings Behavior { get; } = new RichEditBehaviorSettings(); }
     /// <summary>The rich-text editor: the opened document's bytes are kept; Save hands them to the auto-saving handler.</summary>
     public class ASPxRichEdit : ASPxWebControl
     {
@@ -68,7 +69,7 @@ namespace DevExpress.Web.ASPxRichEdit
 namespace DevExpress.Web.ASPxHtmlEditor
 {
     public enum HtmlEditorImportFormat { Rtf, Docx, Mht, Odt, Txt, Doc, Html }
-    public class HtmlEditorImageUploadSettings { public string UploadImageFolder { get; set; } }
+    public class HtmlEditorImageUploadSettings { public string UploadImageFolder { get; set; } public string UploadFolder { get; set; } }
     public class HtmlEditorInsertImageDialogSettings { public HtmlEditorImageUploadSettings SettingsImageUpload { get; } = new HtmlEditorImageUploadSettings(); }
     public class HtmlEditorDialogSettings { public HtmlEditorInsertImageDialogSettings InsertImageDialog { get; } = new HtmlEditorInsertImageDialogSettings(); }
     public class ASPxHtmlEditor : ASPxWebControl

@@ -99,6 +99,7 @@ namespace DevExpress.Web
         public int PageIndex { get; set; }
         public string EmptyDataText { get; set; }
         public AppearanceStyle ItemStyle { get; } = new AppearanceStyle();
+        public BorderSettings Border { get; } = new BorderSettings();
         public DataViewPagerSettings PagerSettings { get; } = new DataViewPagerSettings();
         public event EventHandler<DataViewItemCommandEventArgs> ItemCommand;
         public override void DataBind()

@@ -17,7 +17,7 @@ namespace GdPicture10
     public enum DocumentFormat
     {
         DocumentFormatUNKNOWN = 0, DocumentFormatBMP, DocumentFormatJPEG, DocumentFormatPNG, DocumentFormatGIF,
-        DocumentFormatTIFF, DocumentFormatICO, DocumentFormatEMF, DocumentFormatWMF, DocumentFormatPDF
+        DocumentFormatTIFF, DocumentFormatICO, DocumentFormatEMF, DocumentFormatWMF, DocumentFormatPDF, DocumentFormatDICOM
     }
 
     public enum ImageColorSpace

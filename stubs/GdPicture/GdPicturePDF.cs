@@ -18,7 +18,7 @@ using PdfSharp.Pdf.IO;
 
 namespace GdPicture10
 {
-    public class GdPicturePDF : IDisposable
+    public partial class GdPicturePDF : IDisposable
     {
         private PdfDocument doc;
         private int page = 1;

@@ -383,6 +383,15 @@ Namespace MelranexWorkflow
         Public Property TRANSNODETOOLTIP As String
 
         ''' <summary>For "any n participants": n must be at least 1 and at most the step's participants.</summary>
+        Public Sub New()
+        End Sub
+
+        ' A transition loaded by its id (as the web client's REST workflow service opens one).
+        Public Sub New(ByVal TransID As String)
+            Dim dt As DataTable = QueryTable("SELECT * FROM WFSTEPTRANSITIONS WHERE TRANSID=@TRANSID", "TRANSID", TransID)
+            If dt.Rows.Count > 0 Then FillFromRow(Me, dt.Rows(0)) Else Me.TRANSID = TransID
+        End Sub
+
         Public Function ValidateParticipantCount(ByRef objStep As WFSteps) As Boolean
             Dim intCount As Integer = (objStep.PARTICIPANTS & "").Split(","c).Count(Function(s) s.Trim <> "")
             Return PARTICIPANTCOUNT >= 1 AndAlso PARTICIPANTCOUNT <= intCount

@@ -35,7 +35,7 @@ namespace DevExpress.XtraReports.UI
     }
 
     public class Band : XRControl { }
-    public class DetailBand : Band { }
+    public class DetailBand : Band { public List<SubBand> SubBands { get; } = new List<SubBand>(); }
     public class GroupHeaderBand : Band { public List<GroupField> GroupFields { get; } = new List<GroupField>(); }
 
     public partial class XtraReport : Band

@@ -68,7 +68,8 @@ namespace DevExpress.XtraReports.UI
     }
     public partial class XtraReport
     {
-        public System.Drawing.Printing.Margins Margins { get; set; } = new System.Drawing.Printing.Margins(100, 100, 100, 100);
+        public DevExpress.Drawing.DXMargins Margins { get; set; } = new DevExpress.Drawing.DXMargins(100, 100, 100, 100);
+        public string Version { get; set; }
         public int PageWidth { get; set; } = 850;
         public DevExpress.Drawing.Printing.DXPaperKind PaperKind { get; set; } = DevExpress.Drawing.Printing.DXPaperKind.Letter;
         public bool Landscape { get; set; }

@@ -43,6 +43,12 @@ namespace DevExpress.Drawing
     [System.Flags]
     public enum DXFontStyle { Regular = 0, Bold = 1, Italic = 2, Underline = 4, Strikeout = 8 }
     public enum DXGraphicsUnit { World, Display, Pixel, Point, Inch, Document, Millimeter }
+    /// <summary>Page margins of a report (in hundredths of an inch).</summary>
+    public class DXMargins
+    {
+        public DXMargins(float left, float right, float top, float bottom) { Left = left; Right = right; Top = top; Bottom = bottom; }
+        public float Left { get; set; } public float Right { get; set; } public float Top { get; set; } public float Bottom { get; set; }
+    }
     public class DXFontAdditionalProperty { public DXFontAdditionalProperty(string name, object value) { Name = name; Value = value; } public string Name { get; } public object Value { get; } }
     public class DXFont
     {

@@ -14,6 +14,7 @@ namespace DevExpress.XtraRichEdit.API.Native
     public class DocumentImageCollection : List<DocumentImage>
     {
         public DocumentImage Insert(DocumentPosition pos, Image image) { var d = new DocumentImage { Image = image, Position = pos.Position }; Add(d); return d; }
+        public DocumentImage Append(Image image) { var d = new DocumentImage { Image = image, Position = -1 }; Add(d); return d; }
     }
 
     public partial class SubDocument
