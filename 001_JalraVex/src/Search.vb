@@ -474,6 +474,15 @@ Public Class SearchProfile : Implements ISearchProfile
             _SSNO = value
         End Set
     End Property
+    ' The web client's name of SSNO.
+    Public Property ISearchProfile_SSNO As String
+        Get
+            Return SSNO
+        End Get
+        Set(ByVal value As String)
+            SSNO = value
+        End Set
+    End Property
 
     Private _DataType As String
     Public Property DataType() As String Implements ISearchProfile.DataType

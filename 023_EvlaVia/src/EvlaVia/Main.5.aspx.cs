@@ -37,7 +37,7 @@ namespace EvlaVia
         {
             AdvancedSearch obj1 = new AdvancedSearch();
             string[] parts = SID.Split('#');
-            Search objSearch = new Search();
+            Classes.Search objSearch = new Classes.Search();
             if (parts[0].ToString() == "SS9999")
             {
                 HttpContext.Current.Session["SELECTEDSEARCH"] = "PENDINGRETENTIONRECORDS";

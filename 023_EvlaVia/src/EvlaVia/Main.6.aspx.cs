@@ -63,7 +63,7 @@ namespace EvlaVia
                 {
                     if (btnSearchMain.Text.Trim() != "")
                     {
-                        Search objSearch = new Search() { blnquicksearch = true };
+                        Classes.Search objSearch = new Classes.Search() { blnquicksearch = true };
 
                         DataSet dsSaveSearchTable = objSearch.CreateSaveSearch();
 

@@ -486,7 +486,7 @@ namespace RESTMelranex
                 mainmodule.ConnectionString = connStr;
 
                 
-                DataSet SearchResult = Task.Run(async () => { return await objsearch.SetSearchQueryFromDB(); }).GetAwaiter().GetResult();
+                DataSet SearchResult = objsearch.SetSearchQueryFromDB();
                 mainmodule.CloseConnection();
 
                 int TableIndex;

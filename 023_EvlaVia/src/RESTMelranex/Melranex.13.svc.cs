@@ -335,7 +335,7 @@ namespace RESTMelranex
                 }
 
                 JalraVex.mainmodule.ConnectionString = connStr;
-                DataSet ds = Task.Run(async () => await objsearch.SetSearchQueryFromDB()).GetAwaiter().GetResult();
+                DataSet ds = objsearch.SetSearchQueryFromDB();
                 JalraVex.mainmodule.CloseConnection();
                 int _HasData = 0;
 

@@ -13,6 +13,7 @@ using JalraVex;
 using JalraVex.MelranexWorkflow;
 using Resources;
 using System.Web.Services;
+using PDFSignDll;
 
 namespace RESTMelranex
 {

@@ -1,0 +1,147 @@
+// EvlaVia.Classes.Search: the web client's search (the explorer's search box, free and advanced search), missing
+// from the files and written from its callers. The criteria travel in the saved-search tables (SAVESEARCH and
+// SSPROFILE, as the callers fill them); the search itself is JalraVex.Search's (ADVANCESEARCH), and its rows become
+// rows of the explorer grid (ClsGrid.GridTable).
+using System;
+using System.Collections.Generic;
+using System.Data;
+using System.Data.SqlClient;
+using System.IO;
+using System.Reflection;
+
+namespace EvlaVia.Classes
+{
+    public class Search
+    {
+        /// <summary>A search from the explorer's search box.</summary>
+        public bool blnquicksearch { get; set; }
+        /// <summary>Files under a retention policy are listed too.</summary>
+        public bool blnShowRetentionRecords { get; set; }
+        public string StrCalledFrom { get; set; }
+
+        /// <summary>Empty SAVESEARCH and SSPROFILE tables (the columns of SAVESEARCH and SAVESEARCHPROFILE).</summary>
+        public DataSet CreateSaveSearch()
+        {
+            var ds = new DataSet();
+            using (var con = new SqlConnection(Common.GetConnStr()))
+            {
+                new SqlDataAdapter("SELECT * FROM SAVESEARCH WHERE 1 = 0", con).FillSchema(ds, SchemaType.Source, "SAVESEARCH");
+                new SqlDataAdapter("SELECT * FROM SAVESEARCHPROFILE WHERE 1 = 0", con).FillSchema(ds, SchemaType.Source, "SSPROFILE");
+            }
+            foreach (DataTable t in ds.Tables) { t.PrimaryKey = new DataColumn[0]; foreach (DataColumn c in t.Columns) { c.AllowDBNull = true; c.ReadOnly = false; } }
+            return ds;
+        }
+
+        static void Assign(object target, DataRow row)
+        {
+            foreach (DataColumn c in row.Table.Columns)
+            {
+                PropertyInfo p = target.GetType().GetProperty(c.ColumnName, BindingFlags.Public | BindingFlags.Instance | BindingFlags.IgnoreCase);
+                if (p == null || !p.CanWrite || row[c] == DBNull.Value) continue;
+                Type t = Nullable.GetUnderlyingType(p.PropertyType) ?? p.PropertyType;
+                object v = row[c];
+                if (t == typeof(bool) && v is string s) v = s == "Y" || s == "1" || string.Equals(s, "true", StringComparison.OrdinalIgnoreCase);
+                p.SetValue(target, t.IsEnum ? Enum.ToObject(t, Convert.ToInt32(v)) : Convert.ChangeType(v, t));
+            }
+        }
+
+        /// <summary>Runs the search that the SAVESEARCH row (and its SSPROFILE rows) of dsSaveSearch describes, or the
+        /// saved search ssno when no tables are given; the result is ADVANCESEARCH's (rows, then the security rows).</summary>
+        public DataSet Advance_Search_Execute(string ssno, DataSet dsSaveSearch = null)
+        {
+            if (dsSaveSearch == null)
+            {
+                dsSaveSearch = CreateSaveSearch();
+                using (var con = new SqlConnection(Common.GetConnStr()))
+                {
+                    var a = new SqlDataAdapter("SELECT * FROM SAVESEARCH WHERE SSNO = @SSNO", con);
+                    a.SelectCommand.Parameters.AddWithValue("@SSNO", ssno ?? "");
+                    a.Fill(dsSaveSearch.Tables["SAVESEARCH"]);
+                    var b = new SqlDataAdapter("SELECT * FROM SAVESEARCHPROFILE WHERE SSNO = @SSNO", con);
+                    b.SelectCommand.Parameters.AddWithValue("@SSNO", ssno ?? "");
+                    b.Fill(dsSaveSearch.Tables["SSPROFILE"]);
+                }
+            }
+            DataTable ss = dsSaveSearch.Tables["SAVESEARCH"];
+            if (ss == null || ss.Rows.Count == 0) return null;
+            using (var search = new JalraVex.Search())
+            {
+                Assign(search, ss.Rows[ss.Rows.Count - 1]);
+                search.Archived = blnShowRetentionRecords || search.Archived;
+                var profiles = new List<JalraVex.SearchProfile>();
+                if (dsSaveSearch.Tables["SSPROFILE"] != null)
+                    foreach (DataRow r in dsSaveSearch.Tables["SSPROFILE"].Rows)
+                    {
+                        var p = new JalraVex.SearchProfile();
+                        Assign(p, r);
+                        profiles.Add(p);
+                    }
+                search.PROFILEDETAILS = profiles;
+                return search.SetSearchQueryFromDB();
+            }
+        }
+
+        /// <summary>The free-text search of the search page: the words in names, indexes and/or contents.</summary>
+        public DataSet Free_Search(string text, bool inName, bool inIndex, bool inContent)
+        {
+            DataSet ds = CreateSaveSearch();
+            DataRow r = ds.Tables["SAVESEARCH"].NewRow();
+            r["CONDFLG"] = "0";
+            r["SFNAME"] = inName ? "Y" : "N";
+            r["SDESC"] = inIndex ? "Y" : "N";
+            r["SCONT"] = inContent ? "Y" : "N";
+            if (ds.Tables["SAVESEARCH"].Columns.Contains("SEARCHTEXT")) r["SEARCHTEXT"] = text;
+            ds.Tables["SAVESEARCH"].Rows.Add(r);
+            using (var search = new JalraVex.Search())
+            {
+                Assign(search, r);
+                search.SEARCHTEXT = text;
+                search.PROFILEDETAILS = new List<JalraVex.SearchProfile>();
+                return search.SetSearchQueryFromDB();
+            }
+        }
+
+        /// <summary>The search's rows as rows of the explorer grid (ClsGrid.GridTable's columns).</summary>
+        public DataTable FillMainGrid(DataSet dsSearch)
+        {
+            DataTable dt;
+            using (var grid = new ClsGrid()) dt = grid.GridTable().Clone();
+            if (dsSearch == null || dsSearch.Tables.Count == 0) return dt;
+            foreach (DataRow s in dsSearch.Tables[0].Rows)
+            {
+                DataRow dr = dt.NewRow();
+                Func<string, object> f = n => s.Table.Columns.Contains(n) ? s[n] : DBNull.Value;
+                string id = Convert.ToString(f("FFID")), name = Convert.ToString(f("FNAME"));
+                dr["ID"] = id;
+                dr["NAME"] = name;
+                dr["DESCRIPTION"] = f("FDESC");
+                dr["CREATED DATE"] = f("CRDATE");
+                dr["MODIFIED DATE"] = f("MDDATE");
+                dr["SEID"] = f("SEID");
+                dr["OWNERID"] = f("OWNERID");
+                dr["FOLDERHEADERID"] = f("PARENTID");
+                if (id.StartsWith("FL"))
+                {
+                    string ext = Path.GetExtension(name);
+                    dr["EXTENSION"] = ext;
+                    dr["TYPE"] = ext.TrimStart('.').ToUpperInvariant();
+                    dr["ICON"] = ext.Length > 1 ? ext.Substring(1).ToLowerInvariant() + ".png" : "others.png";
+                    if (f("FSIZE") != DBNull.Value)
+                    {
+                        dr["SIZE"] = Convert.ToDouble(f("FSIZE"));
+                        dr["DISPLAY SIZE"] = Common.DisplayFileSize(Convert.ToDecimal(f("FSIZE")));
+                    }
+                }
+                else
+                {
+                    dr["TYPE"] = "Folder";
+                    dr["ICON"] = (f("ICONID") == DBNull.Value ? "1" : Convert.ToString(f("ICONID"))) + ".png";
+                }
+                string path = Common.GetPath(id, "N");
+                dr["PATH"] = path.Contains(">") ? path.Split('>')[1] : path;
+                dt.Rows.Add(dr);
+            }
+            return dt;
+        }
+    }
+}
