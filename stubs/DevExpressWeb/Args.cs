@@ -55,7 +55,12 @@ namespace DevExpress.Web
     public class ASPxGridViewClientJSPropertiesEventArgs : EventArgs { public System.Collections.Generic.Dictionary<string, object> Properties { get; } = new System.Collections.Generic.Dictionary<string, object>(); }
     public class ASPxGridViewExportRenderingEventArgs : EventArgs { public DevExpress.XtraPrinting.BrickStyle BrickStyle { get; } = new DevExpress.XtraPrinting.BrickStyle(); public object ImageValue { get; set; } public GridViewDataColumn Column { get; set; } public object Value { get; set; } public string Text { get; set; } public GridViewRowType RowType { get; set; } public int VisibleIndex { get; set; } }
     public class ASPxGridViewCustomButtonCallbackEventArgs : EventArgs { public string ButtonID { get; set; } public int VisibleIndex { get; set; } }
-    public class ASPxGridViewColumnDataEventArgs : EventArgs { public GridViewColumn Column { get; set; } public int ListSourceRowIndex { get; set; } public object Value { get; set; } public bool IsGetData { get; set; } }
+    public class ASPxGridViewColumnDataEventArgs : EventArgs
+    {
+        public GridViewColumn Column { get; set; } public int ListSourceRowIndex { get; set; } public object Value { get; set; } public bool IsGetData { get; set; }
+        internal Func<string, object> Field;
+        public object GetListSourceFieldValue(string fieldName) { return Field == null ? null : Field(fieldName); }
+    }
 }
 
 namespace DevExpress.Web.Data

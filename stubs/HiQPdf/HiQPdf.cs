@@ -31,10 +31,11 @@ namespace HiQPdf
     }
     public class PdfSecurity { public string OpenPassword { get; set; } public string PermissionsPassword { get; set; } public bool AllowPrinting { get; set; } = true; }
     public class PdfPageObject { }
-    public class PdfHtml : PdfPageObject { public PdfHtml(float x, float y, string html, string baseUrl) { Html = html; } public PdfHtml(float x, float y, float width, string html, string baseUrl) : this(x, y, html, baseUrl) { } public string Html { get; } }
-    public class PdfText : PdfPageObject { public PdfText(float x, float y, string text, Font font) { Text = text; } public PdfText(float x, float y, float width, string text, Font font) : this(x, y, text, font) { } public string Text { get; } public PdfTextHAlign HorizontalAlign { get; set; } public Color ForeColor { get; set; } }
+    public class PdfHtml : PdfPageObject { public PdfHtml(float x, float y, string html, string baseUrl) { Html = html; } public PdfHtml(float x, float y, float width, string html, string baseUrl) : this(x, y, html, baseUrl) { } public string Html { get; } public bool FitDestHeight { get; set; } public bool FontEmbedding { get; set; } }
+    public class PdfText : PdfPageObject { public PdfText(float x, float y, string text, Font font) { Text = text; } public PdfText(float x, float y, float width, string text, Font font) : this(x, y, text, font) { } public string Text { get; } public PdfTextHAlign HorizontalAlign { get; set; } public Color ForeColor { get; set; } public bool EmbedSystemFont { get; set; } }
     public class PdfImage : PdfPageObject { public PdfImage(float x, float y, Image image) { } public PdfImage(float x, float y, float width, Image image) { } }
-    public class PdfRectangle : PdfPageObject { public PdfRectangle(float x, float y, float width, float height) { } public Color ForeColor { get; set; } public Color BackColor { get; set; } public float LineWidth { get; set; } }
+    public class PdfLineStyle { public float LineWidth { get; set; } = 1; }
+    public class PdfRectangle : PdfPageObject { public PdfRectangle(float x, float y, float width, float height) { } public Color ForeColor { get; set; } public Color BackColor { get; set; } public PdfLineStyle LineStyle { get; } = new PdfLineStyle(); }
     public class PdfDocumentHeader
     {
         public bool Enabled { get; set; }

@@ -24,6 +24,9 @@ namespace EvlaVia
     /// <summary>Answers of the file server to a domain sign-in (clsSocket.DOMAINUSER_AUTHENTICATION; 3 also when it cannot be asked).</summary>
     public enum DOMAIN_LOGIN_RESULT { DOMAIN_AUTHENTICATION_OK = 1, DOMAIN_AUTHENTICATION_NOK = 2, DOMAIN_AUTHENTICATION_FAIL = 3 }
 
+    /// <summary>What a folder listing shows (FILLFOLDERFILES' INTID): its folders and files.</summary>
+    public static class DisplayMode { public const short Both = 3; }
+
     /// <summary>Length of an original file id (FL + 8 digits); version ids are longer.</summary>
     public enum VersionWord : long { OriginalFileid = 10 }
 

@@ -8,5 +8,8 @@ namespace RESTMelranex
     public enum SaveAction { Add, Update, Delete }
 
     /// <summary>What a REST folder listing asks the folder-detail procedure for (its FLAG).</summary>
+    /// <summary>What GETALL returns (its INTID): the profiles available in a folder.</summary>
+    public enum Profile_operation { fillProfilesByFolderID = 10 }
+
     public enum Folder_getlistFlag { ALL, CABINET, ByUser, ByFlag, ByCreateDays, ByLastModifiedDays, ByLastAccessedDays, FolderPath, FolderSearchContents }
 }

@@ -17,7 +17,8 @@ namespace EvlaVia.Classes
         public bool blnquicksearch { get; set; }
         /// <summary>Files under a retention policy are listed too.</summary>
         public bool blnShowRetentionRecords { get; set; }
-        public string StrCalledFrom { get; set; }
+        public enum ECalledFrom { FromEvlaVia, FromProfileSearch }
+        public ECalledFrom StrCalledFrom { get; set; }
 
         /// <summary>Empty SAVESEARCH and SSPROFILE tables (the columns of SAVESEARCH and SAVESEARCHPROFILE).</summary>
         public DataSet CreateSaveSearch()
@@ -67,6 +68,8 @@ namespace EvlaVia.Classes
             using (var search = new JalraVex.Search())
             {
                 Assign(search, ss.Rows[ss.Rows.Count - 1]);
+                if (StrCalledFrom == ECalledFrom.FromProfileSearch) search.CalledFrom = JalraVex.Search.eCalledFrom.FromProfileSearch;
+                else if (blnquicksearch) search.CalledFrom = JalraVex.Search.eCalledFrom.FromQuickSearch;
                 search.Archived = blnShowRetentionRecords || search.Archived;
                 var profiles = new List<JalraVex.SearchProfile>();
                 if (dsSaveSearch.Tables["SSPROFILE"] != null)
