@@ -1,0 +1,141 @@
+// The members of ClsProfile that its other parts, the pages and the REST service call and no file declares,
+// written from their callers (and, where 056's profile grid has the same helper, from its version there).
+using System;
+using System.Collections;
+using System.Data;
+using System.Data.SqlClient;
+using System.Globalization;
+using System.Linq;
+
+namespace EvlaVia
+{
+    public partial class ClsProfile
+    {
+        static DataTable Query(string sql, params object[] values)
+        {
+            var dt = new DataTable();
+            using (var con = new SqlConnection(Common.GetConnStr()))
+            using (var da = new SqlDataAdapter(sql, con))
+            {
+                for (int i = 0; i < values.Length; i++) da.SelectCommand.Parameters.AddWithValue("@p" + i, values[i] ?? DBNull.Value);
+                da.Fill(dt);
+            }
+            return dt;
+        }
+
+        /// <summary>A date written yyyy-MM-dd... (the start of an ISO date); DateTime.MinValue when it is none.</summary>
+        public DateTime ConvertISODate(string str)
+        {
+            try { return new DateTime(int.Parse(str.Substring(0, 4)), int.Parse(str.Substring(5, 2)), int.Parse(str.Substring(8, 2))); }
+            catch (Exception) { return DateTime.MinValue; }
+        }
+
+        /// <summary>The properties that others depend on, with every property of dtProp that is no lookup result
+        /// (056's GetLiveMasterPropIDs).</summary>
+        public ArrayList GetLiveMasterPropIDs(DataTable dtExt_prop, DataTable dtProp)
+        {
+            var dependent = new ArrayList();
+            var master = new ArrayList();
+            if (dtExt_prop != null)
+                foreach (DataRow r in dtExt_prop.Rows)
+                {
+                    if (r["DEPENDENTON"].ToString().Trim() == "") continue;
+                    foreach (string d in r["DEPENDENTON"].ToString().Split(','))
+                        if (d.Trim() != "" && !dependent.Contains(d)) dependent.Add(d);
+                    foreach (string m in r["PROPERTYIDS"].ToString().Split(','))
+                        if (m.Trim() != "" && !master.Contains(m)) master.Add(m);
+                }
+            if (dtProp != null)
+                foreach (DataRow r in dtProp.Rows)
+                {
+                    string id = r["PROPERTYID"].ToString();
+                    if (!master.Contains(id) && !dependent.Contains(id)) dependent.Add(id);
+                }
+            return dependent;
+        }
+
+        /// <summary>The values a list property offers (PROPERTYVALUE), as text P1 and value P2.</summary>
+        public DataTable getdynamivpropvals(string propertyId)
+        {
+            return Query("SELECT PROPERTYVALUE AS P1, PROPERTYVALUE AS P2 FROM PROPERTYVALUE WHERE PROPERTYID = @p0 ORDER BY PID", propertyId);
+        }
+
+        /// <summary>The users and/or groups a user/group property offers (its DYNAMIC_TAGS name U and/or G; none: both),
+        /// as NAME and ID.</summary>
+        public DataTable getUserGroupProps(string dynamicTags)
+        {
+            string tags = (dynamicTags ?? "").ToUpperInvariant();
+            bool users = tags == "" || tags.Contains("U"), groups = tags == "" || tags.Contains("G");
+            var dt = new DataTable();
+            dt.Columns.Add("NAME"); dt.Columns.Add("ID");
+            if (users) foreach (DataRow r in Query("SELECT USERNAME, USERID FROM USERMASTER WHERE ISNULL(DELFLAG, 'N') <> 'Y' ORDER BY USERNAME").Rows) dt.Rows.Add(r[0], r[1]);
+            if (groups) foreach (DataRow r in Query("SELECT GROUPNAME, GROUPID FROM GROUPMASTER ORDER BY GROUPNAME").Rows) dt.Rows.Add(r[0], r[1]);
+            return dt;
+        }
+
+        /// <summary>The lookup values of an external property: the query its profile's EXT_PROFILE_DETAIL row holds for it,
+        /// run on the repository's database, as a table named after the property (empty for lookups in another data source).</summary>
+        public DataSet getExternalProps(string propertyId)
+        {
+            var ds = new DataSet();
+            DataRow ext = Query("SELECT QUERY, DSNNAME, PROPERTYIDS FROM EXT_PROFILE_DETAIL").Rows.Cast<DataRow>()
+                .FirstOrDefault(r => r["PROPERTYIDS"].ToString().Split(',').Select(s => s.Trim()).Contains(propertyId));
+            DataTable dt = ext == null || ext["DSNNAME"].ToString().Trim() != "" || ext["QUERY"].ToString().Trim() == ""
+                ? new DataTable() : Query(ext["QUERY"].ToString());
+            if (dt.Columns.Count == 0) dt.Columns.Add("VALUE");
+            dt.TableName = propertyId;
+            ds.Tables.Add(dt);
+            return ds;
+        }
+
+        /// <summary>The audit remark of an index change: for each property whose value differs between the two tables
+        /// (PROPERTYID, PROPERTYNAME, PROPERTYVALUE), "name: old to new".</summary>
+        public string SetAuditTrail(DataTable dtBefore, DataTable dtAfter)
+        {
+            if (dtBefore == null || dtAfter == null) return "";
+            var parts = new System.Collections.Generic.List<string>();
+            foreach (DataRow a in dtAfter.Rows)
+            {
+                string id = a["PROPERTYID"].ToString();
+                DataRow b = dtBefore.Rows.Cast<DataRow>().FirstOrDefault(r => r["PROPERTYID"].ToString() == id);
+                string oldV = b == null ? "" : b["PROPERTYVALUE"].ToString(), newV = a["PROPERTYVALUE"].ToString();
+                if (!string.Equals(oldV, newV, StringComparison.OrdinalIgnoreCase))
+                {
+                    string name = dtAfter.Columns.Contains("PROPERTYNAME") ? a["PROPERTYNAME"].ToString() : id;
+                    parts.Add(name + ": " + string.Format(Resources.Resource.AuditRemarks_FromTo, oldV, newV));
+                }
+            }
+            return string.Join("; ", parts);
+        }
+
+        /// <summary>All profiles (PROFILEID, PROFILENAME, PROFILEDESC).</summary>
+        public DataTable Fill_Profile(bool blnAll)
+        {
+            return Query("SELECT PROFILEID, PROFILENAME, ISNULL(PROFILEDESC, '') AS PROFILEDESC, ISLIVE FROM PROFILE ORDER BY PROFILENAME");
+        }
+
+        /// <summary>The profiles available for a file or folder, its own marked DEFAULTPROFILE (GETALL).</summary>
+        public DataTable Fill_Profile(string FFID, bool blnAll)
+        {
+            var db = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
+            try
+            {
+                db.OpenConnection();
+                var p = new ArrayList { "INTID", "FID", "UID" };
+                var v = new ArrayList { 10, System.IO.Path.GetFileName(FFID), clsAppSetting.ApplicationSetting.UserID };
+                return db.storeProcedureDataTable("GETALL", p, v);
+            }
+            finally { db.closeConnection(); }
+        }
+
+        /// <summary>The profile templates (TEMPLATEMASTER of type PR), or one of them.</summary>
+        public DataTable Fill_ProfileTemplate()
+        {
+            return Query("SELECT TEMPLATEID, TEMPNAME, TEMPDESC AS DESCRIPTION FROM TEMPLATEMASTER WHERE TEMPTYPE = 'PR' ORDER BY TEMPNAME");
+        }
+        public DataTable Fill_ProfileTemplate(string templateId, bool blnDetail)
+        {
+            return Query("SELECT TEMPLATEID, TEMPNAME, TEMPDESC AS DESCRIPTION FROM TEMPLATEMASTER WHERE TEMPTYPE = 'PR' AND TEMPLATEID = @p0", templateId);
+        }
+    }
+}
