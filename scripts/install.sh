@@ -1,7 +1,7 @@
 #!/usr/bin/env bash
 # Installs what the suite needs to build, run and test on Debian (the README's install command).
 set -e
-pkgs="mono-complete libgdiplus xvfb xauth mono-xsp4 openssl"
+pkgs="mono-complete libgdiplus xvfb xauth mono-xsp4 mono-fastcgi-server4 nginx openssl"
 missing=""
 for p in $pkgs; do dpkg -s "$p" >/dev/null 2>&1 || missing="$missing $p"; done
 if [ -n "$missing" ]; then

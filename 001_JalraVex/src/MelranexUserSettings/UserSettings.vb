@@ -158,6 +158,15 @@ Namespace MelranexUserSettings
         End Sub
 
         Public Function GetTagCodeValue(ByVal prop As UserProperty, Optional ByVal DefaultValue As Object = Nothing) As Object
+            If prop = UserProperty.ModuleAccessRight Then
+                ' The modules of the web client's tree the user may open: the workspace and the documents, and the
+                ' workflows where the edition has them (GalbeRio's ShowWorkFlow).
+                Dim ht As New Hashtable
+                ht("My Workspace") = True
+                ht("Documents") = True
+                ht("Workflow") = ShowWorkFlow
+                Return ht
+            End If
             Dim strTag As String = TagCode(prop)
             If htCurrent.ContainsKey(strTag) AndAlso htCurrent(strTag) IsNot Nothing Then Return htCurrent(strTag)
             Return DefaultValue

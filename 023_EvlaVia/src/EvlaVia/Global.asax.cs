@@ -59,6 +59,8 @@ namespace EvlaVia
             DevExpress.Web.Office.DocumentManager.AutoSaving += DocumentManager_AutoSaving;
 
             DevExpress.Web.ASPxWebControl.BackwardCompatibility.DataControlAllowReadUnlistedFieldsFromClientApiDefaultValue = true;
+            // a web server has no desktop: GalbeRio logs its errors instead of showing them in message boxes
+            GalbeRio.ModMain.show_error = false;
             EvlaVia.Main.Application_Start();
         }
 

@@ -135,7 +135,7 @@ namespace EvlaVia
         protected ASPxGridView GrdMain;
         protected ASPxGridView GrdShare;
         protected ASPxGridView GrdWrkFlowMaster;
-        protected HtmlIframe wfFrame;
+        protected HtmlGenericControl wfFrame;
         protected DevExpress.Web.ASPxScheduler.ASPxScheduler SchCalendar;
         protected HiddenField hdnAppMode;
         protected HiddenField hdnSection;

@@ -2,6 +2,6 @@ namespace EvlaVia.Controls
 {
     public partial class PDFViewer
     {
-        protected global::System.Web.UI.HtmlControls.HtmlIframe ifrmPDFViewer;
+        protected global::System.Web.UI.HtmlControls.HtmlGenericControl ifrmPDFViewer;
     }
 }

@@ -1,0 +1,183 @@
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="EvlaVia.Main" EnableEventValidation="false" %>
+<%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
+<%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web.ASPxTreeList" TagPrefix="dxtl" %>
+<%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web.ASPxScheduler" TagPrefix="dxs" %>
+<%@ Register Assembly="EvlaVia" Namespace="EvlaVia.Controls" TagPrefix="uc" %>
+<%-- The explorer: the controls its code-behind (Main.aspx.cs) declares, in their plainest working markup; the
+     tree (cabinets and folders), the file grid, the preview panel and the search box with the events it handles. --%>
+<!DOCTYPE html>
+<html xmlns="http://www.w3.org/1999/xhtml">
+<head runat="server"><title>Explorer</title><link rel="stylesheet" href="css/site.css" /></head>
+<body>
+<form id="form1" runat="server">
+  <asp:ScriptManager ID="ScriptManager1" runat="server" EnablePageMethods="true" />
+  <asp:HiddenField ID="HdnImportToFolderID" runat="server" />
+  <asp:HiddenField ID="hdnMainIdleTime" runat="server" />
+  <asp:HiddenField ID="hdnOpenTaskInNewPage" runat="server" />
+  <asp:HiddenField ID="hdnshowdocviewer" runat="server" />
+  <asp:HiddenField ID="hdnshowprofile" runat="server" />
+  <asp:HiddenField ID="hdnprofilepanelwidth" runat="server" />
+  <asp:HiddenField ID="hdndocviewerwidth" runat="server" />
+  <asp:HiddenField ID="hdnEnableActivex" runat="server" />
+  <asp:HiddenField ID="hdnWInstID" runat="server" />
+  <asp:HiddenField ID="hdnLastSelectedID" runat="server" />
+  <asp:HiddenField ID="hdnWFGridfilter" runat="server" />
+  <dx:ASPxLoadingPanel ID="lpProcess" runat="server" />
+  <dx:ASPxGlobalEvents ID="ASPxGlobalEvents1" runat="server" />
+  <dx:ASPxCallback ID="callbackMain" runat="server" OnCallback="callbackMain_Callback" />
+  <asp:HiddenField ID="hdn_Openvlt_Mode" runat="server" />
+  <dx:ASPxHiddenField ID="xlsSize" runat="server" />
+  <dx:ASPxSplitter ID="ASPxSplitter1" runat="server" />
+  <dx:ASPxPanel ID="ASPxPanel1" runat="server" />
+  <asp:UpdatePanel ID="UPToolbar" runat="server" UpdateMode="Conditional" OnUnload="UPToolbar_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <asp:ImageButton ID="ImageButton1" runat="server" ImageUrl="~/images/blank.png" />
+  <dx:ASPxMenu ID="ToolbarMain" runat="server" OnItemClick="ToolbarMain_ItemClick" />
+  <asp:UpdatePanel ID="UPBTNFOLDERSEARCH" runat="server" UpdateMode="Conditional" OnUnload="UPBTNFOLDERSEARCH_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxButtonEdit ID="btnFolderSearch_1" runat="server" />
+  <dx:ASPxButtonEdit ID="btnFolderSearch_2" runat="server" />
+  <asp:UpdatePanel ID="UPMainTree" runat="server" UpdateMode="Conditional" OnUnload="UPMainTree_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <dxtl:ASPxTreeList ID="TreeMain" runat="server" OnCustomCallback="TreeMain_CustomCallback" OnVirtualModeCreateChildren="TreeMain_VirtualModeCreateChildren" OnVirtualModeNodeCreated="TreeMain_VirtualModeNodeCreated" OnVirtualModeNodeCreating="TreeMain_VirtualModeNodeCreating" OnHtmlDataCellPrepared="TreeMain_HtmlDataCellPrepared" KeyFieldName="ID" ParentFieldName="PARENTID" />
+  <asp:UpdatePanel ID="UPFolderSearch" runat="server" UpdateMode="Conditional" OnUnload="UPFolderSearch_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <dxtl:ASPxTreeList ID="FolderSearchTree" runat="server" KeyFieldName="ID" ParentFieldName="PARENTID" />
+  <asp:UpdatePanel ID="UPSearchTree" runat="server" UpdateMode="Conditional" OnUnload="UPSearchTree_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <dxtl:ASPxTreeList ID="SearchTree" runat="server" KeyFieldName="ID" ParentFieldName="PARENTID" />
+  <asp:UpdatePanel ID="UPBtnSearch" runat="server" UpdateMode="Conditional" OnUnload="UPBtnSearch_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxButton ID="btnSaveSearchMain" runat="server" />
+  <dx:ASPxButton ID="btnRefineSearchMain" runat="server" />
+  <asp:UpdatePanel ID="UpTopFreeSearch" runat="server" UpdateMode="Conditional" OnUnload="UpTopFreeSearch_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <asp:Panel ID="explorerToolbar" runat="server"></asp:Panel>
+  <dx:ASPxButton ID="btnHome" runat="server" />
+  <dx:ASPxMenu ID="mnuSaveSearch" runat="server" />
+  <dx:ASPxButtonEdit ID="btnSearchMain_new1" runat="server" />
+  <dx:ASPxButtonEdit ID="btnSearchMain_new2" runat="server" />
+  <dx:ASPxButton ID="btnSearchOptions" runat="server" />
+  <table><tr><td id="searchsep" runat="server"></td></tr></table>
+  <dx:ASPxButton ID="btnAdvanceSearch" runat="server" />
+  <dx:ASPxButton ID="btnProfileSearch" runat="server" />
+  <dx:ASPxMenu ID="mnuReport" runat="server" />
+  <asp:HiddenField ID="hdnfldsearchin" runat="server" />
+  <dx:ASPxLabel ID="lblSearchIn" runat="server" />
+  <dx:ASPxButtonEdit ID="btnSearchIn_Main" runat="server" />
+  <dx:ASPxMenu ID="mnuExporter" runat="server" />
+  <asp:Panel ID="sharelinkToolbar" runat="server"></asp:Panel>
+  <dx:ASPxMenu ID="SharedLinkToolbar" runat="server" />
+  <dx:ASPxButton ID="btnShowHideLink" runat="server" />
+  <dx:ASPxLabel ID="lblSR" runat="server" />
+  <dx:ASPxComboBox ID="cmbSR" runat="server" />
+  <dx:ASPxButton ID="btnShowHideSR" runat="server" />
+  <asp:UpdatePanel ID="UPMainTabs" runat="server" UpdateMode="Conditional" OnUnload="UPMainTabs_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxGridViewExporter ID="gvExporter" runat="server" />
+  <dx:ASPxGridView ID="GrdMain" runat="server" OnCustomCallback="GrdMain_CustomCallback" OnHtmlDataCellPrepared="GrdMain_HtmlDataCellPrepared" OnHtmlRowCreated="GrdMain_HtmlRowCreated" OnHtmlRowPrepared="GrdMain_HtmlRowPrepared" OnCustomColumnSort="GrdMain_CustomColumnSort" OnInit="GrdMain_Init" OnDataBinding="GrdMain_DataBinding" />
+  <dx:ASPxGridView ID="GrdShare" runat="server" OnHtmlDataCellPrepared="GrdShare_HtmlDataCellPrepared" OnDataBinding="GrdShare_DataBinding" />
+  <dx:ASPxGridView ID="GrdWrkFlowMaster" runat="server" OnCustomCallback="GrdWrkFlowMaster_CustomCallback" OnHtmlDataCellPrepared="GrdWrkFlowMaster_HtmlDataCellPrepared" OnDataBound="GrdWrkFlowMaster_DataBound" OnDataBinding="GrdWrkFlowMaster_DataBinding" />
+  <div id="wfFrame" runat="server"></div>
+  <dxs:ASPxScheduler ID="SchCalendar" runat="server" />
+  <asp:HiddenField ID="hdnAppMode" runat="server" />
+  <asp:HiddenField ID="hdnSection" runat="server" />
+  <dx:ASPxLoadingPanel ID="lpMainGrid" runat="server" />
+  <dx:SplitterContentControl ID="SplitterContentControl1" runat="server" />
+  <asp:UpdatePanel ID="UPMainPreview" runat="server" UpdateMode="Conditional" OnUnload="UPMainPreview_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxCallbackPanel ID="cbViewer" runat="server" />
+  <dx:ASPxLabel ID="ASPxLabel1" runat="server" />
+  <dx:ASPxButton ID="btnFullScreen" runat="server" />
+  <dx:ASPxButton ID="btnPreviewPDF" runat="server" />
+  <dx:ASPxButton ID="btnDownload" runat="server" />
+  <dx:ASPxButton ID="btnCloseViewer" runat="server" />
+  <div id="divnoprev" runat="server"></div>
+  <asp:Localize ID="Localize2" runat="server" />
+  <div id="divmaxpdflimit" runat="server"></div>
+  <asp:Localize ID="Localize1" runat="server" />
+  <dx:ASPxHiddenField ID="hdnPDFFileData" runat="server" />
+  <uc:XLSViewer ID="xlsviewer1" runat="server" />
+  <uc:RTFViewerNew ID="rtfviewernew1" runat="server" />
+  <uc:GDViewer ID="gdviewer1" runat="server" />
+  <uc:dvEmailReader ID="dvemailreader1" runat="server" />
+  <uc:PDFViewer ID="pdfviewer1" runat="server" />
+  <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional" OnUnload="UpdatePanel1_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxButton ID="btnProfile" runat="server" />
+  <dx:ASPxButton ID="btnNotes" runat="server" />
+  <dx:ASPxButton ID="btnTask" runat="server" />
+  <dx:ASPxButton ID="btnPreivew" runat="server" />
+  <asp:UpdatePanel ID="UpFooter" runat="server" UpdateMode="Conditional" OnUnload="UpFooter_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxLabel ID="stbarLic" runat="server" />
+  <dx:ASPxLabel ID="stbarUser" runat="server" />
+  <dx:ASPxCallbackPanel ID="cbPnlMenu" runat="server" />
+  <dx:ASPxPopupMenu ID="ContextMenuMainGrid" runat="server" />
+  <dx:ASPxPopupMenu ID="ContextMenuWFGrid" runat="server" />
+  <dx:ASPxPopupMenu ID="MnuWFAttachement" runat="server" />
+  <dx:ASPxPopupMenu ID="ContextMenuShareLink" runat="server" />
+  <asp:UpdatePanel ID="uptMenuGrid" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxPopupMenu ID="ContextMenuEmptyGrid" runat="server" />
+  <dx:ASPxPopupMenu ID="ContextMenuColHeader" runat="server" />
+  <dx:ASPxPopupMenu ID="ContextMenuSearch" runat="server" />
+  <dx:ASPxPopupControl ID="GeneralWindow" runat="server" />
+  <dx:ASPxPopupControl ID="ASPxPopupControl2" runat="server" />
+  <dx:PopupControlContentControl ID="PopupControlContentControl3" runat="server" />
+  <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server" />
+  <dx:PopupControlContentControl ID="PopupControlContentControl2" runat="server" />
+  <dx:ASPxPopupControl ID="RightSideWindow_Docviewer" runat="server" />
+  <dx:PopupControlContentControl ID="PopupControlContentControl11" runat="server" />
+  <dx:ASPxPopupControl ID="PopupListGroup" runat="server" />
+  <dx:PopupControlContentControl ID="PopupControlContentControl16" runat="server" />
+  <dx:ASPxPopupControl ID="PopupNewListUser" runat="server" />
+  <dx:PopupControlContentControl ID="PopupControlContentControl15" runat="server" />
+  <dx:ASPxPopupControl ID="PopupEmailConfig" runat="server" />
+  <dx:PopupControlContentControl ID="PopupControlContentControl19" runat="server" />
+  <dx:ASPxPopupControl ID="RightSideWindow" runat="server" />
+  <dx:PopupControlContentControl ID="PopupControlContentControl1" runat="server" />
+  <dx:ASPxPopupControl ID="RightSideWindow_Notes" runat="server" />
+  <dx:PopupControlContentControl ID="PopupControlContentControl7" runat="server" />
+  <dx:ASPxPopupControl ID="WinDocBrowser" runat="server" />
+  <dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" />
+  <dx:ASPxPopupControl ID="WinMessage" runat="server" />
+  <dx:PopupControlContentControl ID="PopupControlContentControl9" runat="server" />
+  <dx:ASPxPopupControl ID="WinConfirmMessage" runat="server" />
+  <dx:PopupControlContentControl ID="PopupControlContentControl6" runat="server" />
+  <dx:ASPxPopupControl ID="ASPxPopupControl1" runat="server" />
+  <dx:ASPxPopupControl ID="popupAboutDVWindow" runat="server" />
+  <dx:PopupControlContentControl ID="PopupControlContentControl8" runat="server" />
+  <dx:ASPxPopupControl ID="ASPxPopupControl3" runat="server" />
+  <dx:ASPxPopupControl ID="popupControl" runat="server" />
+  <dx:PopupControlContentControl ID="PopupControlContentControl4" runat="server" />
+  <dx:ASPxImage ID="ASPxImage2" runat="server" />
+  <dx:ASPxPopupControl ID="ASPxPopupControl4" runat="server" />
+  <dx:PopupControlContentControl ID="PopupControlContentControl10" runat="server" />
+  <dx:ASPxLabel ID="lblUploadedFiles" runat="server" />
+  <dx:ASPxLabel ID="lblUploadedFileLength" runat="server" />
+  <dx:ASPxProgressBar ID="ASPxProgressBar2" runat="server" />
+  <dx:ASPxLabel ID="lblEstimatedTime" runat="server" />
+  <dx:ASPxLabel ID="lblSpeed" runat="server" />
+  <dx:ASPxPopupControl ID="ReportWindow" runat="server" />
+  <dx:PopupControlContentControl ID="PopupControlContentControl12" runat="server" />
+  <dx:ASPxPopupControl ID="lstReportSelection" runat="server" />
+  <dx:PopupControlContentControl ID="PopupControlContentControl13" runat="server" />
+  <dx:ASPxLabel ID="lblListReport" runat="server" />
+  <asp:UpdatePanel ID="pnlLookup" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxGridLookup ID="GridLookup" runat="server" OnDataBinding="GridLookup_DataBinding" />
+  <dx:ASPxGridLookup ID="GridLookUpGroup" runat="server" OnDataBinding="GridLookUpGroup_DataBinding" />
+  <dx:ASPxComboBox ID="AssignPComboBox" runat="server" />
+  <dx:ASPxGridLookup ID="ASPxGridLookup1" runat="server" OnDataBinding="ASPxGridLookup1_DataBinding" />
+  <dx:ASPxSpinEdit ID="versionSpinedit" runat="server" />
+  <dx:ASPxButton ID="lstOk" runat="server" />
+  <dx:ASPxButton ID="lstCancel" runat="server" />
+  <dx:ASPxPopupControl ID="GeneralWindowWFDesigner" runat="server" />
+  <dx:PopupControlContentControl ID="PopupControlContentControl14" runat="server" />
+  <dx:ASPxPopupControl ID="GeneralWindowEditDocument" runat="server" />
+  <dx:PopupControlContentControl ID="PopupControlContentControl17" runat="server" />
+  <dx:ASPxPopupControl ID="GeneralWindowSharedLink" runat="server" />
+  <dx:PopupControlContentControl ID="PopupControlContentControl18" runat="server" />
+  <dx:ASPxPopupControl ID="WFProcessWindow" runat="server" />
+  <dx:PopupControlContentControl ID="PopupControlContentControl20" runat="server" />
+  <dx:ASPxPopupControl ID="GeneralWindowTwoFA" runat="server" />
+  <dx:PopupControlContentControl ID="PopupControlContentControl21" runat="server" />
+  <dx:ASPxPopupControl ID="ASPxPopupControl5" runat="server" />
+  <dx:PopupControlContentControl ID="PopupControlContentControl22" runat="server" />
+  <dx:ASPxLabel ID="ASPxLabel4" runat="server" />
+  <dx:ASPxLabel ID="lblCurrentTheme" runat="server" />
+  <dx:ASPxListBox ID="lstTheme" runat="server" />
+  <dx:ASPxLabel ID="ASPxLabel5" runat="server" />
+  <dx:ASPxButton ID="btnChange" runat="server" />
+  <dx:ASPxTextBox ID="txtCopyLink" runat="server" />
+</form>
+</body>
+</html>

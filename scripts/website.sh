@@ -1,0 +1,74 @@
+#!/usr/bin/env bash
+# Deploys the web client (023_EvlaVia: the site and its REST API /MelranexAPI) and starts it on 127.0.0.1 under Mono's
+# ASP.NET server, with the SQL Server stand-in (scripts/sqlserver.sh) and the file-server stand-in (port 3831) it uses.
+# Debian's xsp4 (4.2) cannot start under Debian's Mono 6.8 (its web source holds a Mono.Security TLS type that Mono 6.8
+# no longer has), so the site runs under the same XSP family's FastCGI server (mono-fastcgi-server4) behind nginx.
+# Usage: scripts/website.sh [start|stop]. Settings (environment): EVLAVIA_PORT (8080; the FastCGI server takes the
+# port 1000 above it), EVLAVIA_SITE (~/.evlavia-site: the deployed site), and scripts/sqlserver.sh's SQLSTANDIN_PORT,
+# SQLSTANDIN_DATA, DVSB_DB.
+set -e
+root="$(cd "$(dirname "$0")/.." && pwd)"
+port="${EVLAVIA_PORT:-8080}"
+site="${EVLAVIA_SITE:-$HOME/.evlavia-site}"
+src="$root/023_EvlaVia/src"
+listening() { (exec 3<>"/dev/tcp/127.0.0.1/$1") 2>/dev/null; }
+
+fcgi=$((port + 1000))
+stop() {
+  # the FastCGI server runs in a process group of its own (xvfb-run, Xvfb, mono): the group is ended
+  [ -f "$site.pid" ] && { kill -- "-$(cat "$site.pid")" 2>/dev/null || true; }
+  for p in "$site.pid" "$site-nginx.pid"; do [ -f "$p" ] && { kill "$(cat "$p")" 2>/dev/null || true; }; rm -f "$p"; done
+  return 0
+}
+if [ "$1" = "stop" ]; then stop; exit 0; fi
+stop
+
+[ -f "$src/bin/Debug/net48/EvlaVia.dll" ] || dotnet build "$src/EvlaVia.csproj" -v q -nologo
+"$root/scripts/sqlserver.sh"
+if ! listening 3831; then
+  fs="$root/stubs/FileServer/bin/Debug/net48/FileServer.exe"
+  [ -f "$fs" ] || dotnet build "$root/stubs/FileServer/FileServer.csproj" -v q -nologo
+  nohup mono "$fs" >"$site-fileserver.log" 2>&1 &
+  echo $! >"$site-fileserver.pid"
+fi
+
+# the site: markup, settings, themes and images beside the compiled assemblies in bin/
+rm -rf "$site" "$site-nginx" && mkdir -p "$site/bin" "$site/Upload" "$site/Temp" "$site/EmailImages"
+cp "$src"/bin/Debug/net48/*.dll "$site/bin/"
+cp "$src"/*.aspx "$src"/*.svc "$src/Global.asax" "$src/Web.config" "$site/"
+cp -r "$src/App_Themes" "$src/images" "$src/css" "$site/"
+sed -i "s/Data Source=127.0.0.1,[0-9]*;/Data Source=127.0.0.1,${SQLSTANDIN_PORT:-14333};/; s/Initial Catalog=DVSB;/Initial Catalog=${DVSB_DB:-DVSB};/" "$site/Web.config"
+
+# under Xvfb: the shared libraries (GalbeRio, JalraVex) are Windows Forms projects whose start needs a display
+MONO_IOMAP=all setsid nohup xvfb-run -a fastcgi-mono-server4 /applications=/:"$site" /socket=tcp:127.0.0.1:$fcgi >"$site.log" 2>&1 &
+echo $! >"$site.pid"
+mkdir -p "$site-nginx/logs"
+cat >"$site-nginx/nginx.conf" <<CONF
+daemon off;
+pid $site-nginx/nginx.pid;
+error_log $site-nginx/logs/error.log;
+events { worker_connections 64; }
+http {
+  access_log $site-nginx/logs/access.log;
+  client_body_temp_path $site-nginx/body; fastcgi_temp_path $site-nginx/fastcgi; proxy_temp_path $site-nginx/proxy;
+  uwsgi_temp_path $site-nginx/uwsgi; scgi_temp_path $site-nginx/scgi;
+  client_max_body_size 30m;
+  server {
+    listen 127.0.0.1:$port;
+    root $site;
+    index Default.aspx;
+    location / {
+      include /etc/nginx/fastcgi_params;
+      fastcgi_param PATH_INFO "";
+      fastcgi_param SCRIPT_FILENAME \$document_root\$fastcgi_script_name;
+      fastcgi_read_timeout 600;
+      fastcgi_pass 127.0.0.1:$fcgi;
+    }
+  }
+}
+CONF
+nohup nginx -p "$site-nginx" -c "$site-nginx/nginx.conf" >"$site-nginx/logs/stdout.log" 2>&1 &
+echo $! >"$site-nginx.pid"
+for i in $(seq 1 600); do listening "$port" && listening "$fcgi" && break; sleep 0.1; done
+listening "$fcgi" || { cat "$site.log"; exit 1; }
+echo "EvlaVia on http://127.0.0.1:$port/Default.aspx (REST API http://127.0.0.1:$port/MelranexAPI/)"
