@@ -51,3 +51,14 @@ INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('2FA_MOBILE', 'FALSE')
 GO
 INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('2FA_REMEMBER', NULL)
 GO
+-- 023: the web client's settings of the defaults user (UR0000, DEFAULTVALUE) and of the administrator (CURRENTVALUE)
+-- that the explorer reads at its start: left panel width, logout after idle minutes, tasks in a new tab, document
+-- preview shown and its width, profile panel shown and its width, search options on, tree sort order (0: date).
+INSERT INTO USER_SETTINGS (USERID, TAGCODE, DEFAULTVALUE, CURRENTVALUE) VALUES
+('UR0000', 'LEFTPANELWIDTH', '250', NULL), ('UR0000', 'WebLogOutOnBrowserIdle', '20', NULL), ('UR0000', 'ShowTaskInNewTab', '0', NULL),
+('UR0000', 'WEBSHOWDOCUMENTPREVIEW', '1', NULL), ('UR0000', 'WebDocumentPreviewWidth', '400', NULL), ('UR0000', 'WebShowProfilePanel', '0', NULL),
+('UR0000', 'WebProfilePanelWidth', '300', NULL), ('UR0000', 'General_EnableSearchOption', '1', NULL), ('UR0000', 'Tag123', '0', NULL),
+('UR0001', 'LEFTPANELWIDTH', '250', '250'), ('UR0001', 'WebLogOutOnBrowserIdle', '20', '20'), ('UR0001', 'ShowTaskInNewTab', '0', '0'),
+('UR0001', 'WEBSHOWDOCUMENTPREVIEW', '1', '1'), ('UR0001', 'WebDocumentPreviewWidth', '400', '400'), ('UR0001', 'WebShowProfilePanel', '0', '0'),
+('UR0001', 'WebProfilePanelWidth', '300', '300'), ('UR0001', 'General_EnableSearchOption', '1', '1'), ('UR0001', 'Tag123', '0', '0')
+GO

@@ -1336,3 +1336,13 @@ GO
 -- 023 EvlaVia: failed sign-ins of a user (the web client's and REST API's login attempts).
 ALTER TABLE USERMASTER ADD FAILEDLOGINATTEMPTS INT NOT NULL DEFAULT 0
 GO
+-- 023 EvlaVia: the session a user is logged in with (SID) and from where (LOGINFROM: 1 desktop, 2 web), cleared at the
+-- site's start and at logout (Main.Application_Start, LogOut_Session).
+ALTER TABLE USERMASTER ADD SID NVARCHAR(100) NULL
+GO
+ALTER TABLE USERMASTER ADD LOGINFROM CHAR(1) NULL
+GO
+ALTER TABLE EXTERNALUSER ADD SID NVARCHAR(100) NULL
+GO
+ALTER TABLE EXTERNALUSER ADD LOGINFROM CHAR(1) NULL
+GO
