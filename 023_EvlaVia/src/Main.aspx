@@ -36,7 +36,7 @@
   <dx:ASPxButtonEdit ID="btnFolderSearch_1" runat="server" />
   <dx:ASPxButtonEdit ID="btnFolderSearch_2" runat="server" />
   <asp:UpdatePanel ID="UPMainTree" runat="server" UpdateMode="Conditional" OnUnload="UPMainTree_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-  <dxtl:ASPxTreeList ID="TreeMain" runat="server" OnCustomCallback="TreeMain_CustomCallback" OnVirtualModeCreateChildren="TreeMain_VirtualModeCreateChildren" OnVirtualModeNodeCreated="TreeMain_VirtualModeNodeCreated" OnVirtualModeNodeCreating="TreeMain_VirtualModeNodeCreating" OnHtmlDataCellPrepared="TreeMain_HtmlDataCellPrepared" KeyFieldName="ID" ParentFieldName="PARENTID" />
+  <dxtl:ASPxTreeList ID="TreeMain" runat="server" OnCustomCallback="TreeMain_CustomCallback" OnVirtualModeCreateChildren="TreeMain_VirtualModeCreateChildren" OnVirtualModeNodeCreated="TreeMain_VirtualModeNodeCreated" OnVirtualModeNodeCreating="TreeMain_VirtualModeNodeCreating" OnHtmlDataCellPrepared="TreeMain_HtmlDataCellPrepared" KeyFieldName="ID" ParentFieldName="PARENTID" ClientSideEvents-FocusedNodeChanged="function(s, e) { __doPostBack('', 'FillGrid_EXPLORERMODE##'); }" />
   <asp:UpdatePanel ID="UPFolderSearch" runat="server" UpdateMode="Conditional" OnUnload="UPFolderSearch_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dxtl:ASPxTreeList ID="FolderSearchTree" runat="server" KeyFieldName="ID" ParentFieldName="PARENTID" />
   <asp:UpdatePanel ID="UPSearchTree" runat="server" UpdateMode="Conditional" OnUnload="UPSearchTree_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>

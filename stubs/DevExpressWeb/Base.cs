@@ -27,6 +27,7 @@ namespace DevExpress.Web
         public string CloseUp { get { return this["CloseUp"]; } set { this["CloseUp"] = value; } }
         public string ButtonClick { get { return this["ButtonClick"]; } set { this["ButtonClick"] = value; } }
         public string FocusedRowChanged { get { return this["FocusedRowChanged"]; } set { this["FocusedRowChanged"] = value; } }
+        public string FocusedNodeChanged { get { return this["FocusedNodeChanged"]; } set { this["FocusedNodeChanged"] = value; } }
         public string RowClick { get { return this["RowClick"]; } set { this["RowClick"] = value; } }
         public string RowDblClick { get { return this["RowDblClick"]; } set { this["RowDblClick"] = value; } }
         public string SelectionChanged { get { return this["SelectionChanged"]; } set { this["SelectionChanged"] = value; } }

@@ -93,16 +93,21 @@ namespace DevExpress.Web.ASPxTreeList
     public delegate void TreeListHtmlRowEventHandler(object sender, TreeListHtmlRowEventArgs e);
     public delegate void TreeListHtmlDataCellEventHandler(object sender, TreeListHtmlDataCellEventArgs e);
 
-    public class ASPxTreeList : ASPxWebControl, IPostBackEventHandler
+    /// <summary>The tree: nodes made (virtual mode) from the page's handlers when first needed; the first root is
+    /// focused until a node is clicked. A click puts the node's key and its ancestors' into the tree's posted value
+    /// (read back before the page loads) and runs the client FocusedNodeChanged handler, or posts back to the tree.</summary>
+    public class ASPxTreeList : ASPxWebControl, IPostBackEventHandler, IPostBackDataHandler
     {
         readonly List<TreeListNode> roots = new List<TreeListNode>();
         readonly Dictionary<string, TreeListNode> all = new Dictionary<string, TreeListNode>();
+        bool built;
+        string[] postedPath;
+        TreeListNode focused;
         public ASPxTreeList() : base(HtmlTextWriterTag.Div) { }
         public object DataSource { get; set; }
         public string KeyFieldName { get; set; }
         public string ParentFieldName { get; set; }
         public List<TreeListDataColumn> Columns { get; } = new List<TreeListDataColumn>();
-        public TreeListNode FocusedNode { get; private set; }
         public event TreeListVirtualModeCreateChildrenEventHandler VirtualModeCreateChildren;
         public event TreeListVirtualModeNodeCreatingEventHandler VirtualModeNodeCreating;
         public event TreeListVirtualNodeEventHandler VirtualModeNodeCreated;
@@ -111,22 +116,48 @@ namespace DevExpress.Web.ASPxTreeList
         public event TreeListHtmlDataCellEventHandler HtmlDataCellPrepared;
         public event EventHandler FocusedNodeChanged;
 
-        public TreeListNode FindNodeByKeyValue(string key) { TreeListNode n; return key != null && all.TryGetValue(key, out n) ? n : null; }
-        public void RefreshVirtualTree() { roots.Clear(); all.Clear(); }
+        void EnsureNodes()
+        {
+            if (built || VirtualModeCreateChildren == null) return;
+            built = true;
+            roots.AddRange(CreateChildren(null, null));
+            if (postedPath != null)
+            {
+                // expand the posted node's ancestors (root first), then focus it
+                TreeListNode n = null;
+                for (int i = postedPath.Length - 1; i >= 0; i--)
+                {
+                    n = FindNodeByKeyValue(postedPath[i]);
+                    if (n == null) break;
+                    if (i > 0) Expand(n);
+                }
+                if (n != null) { focused = n; Expand(n); }
+            }
+            if (focused == null && roots.Count > 0) focused = roots[0];
+        }
+        void Expand(TreeListNode n)
+        {
+            n.Expanded = true;
+            if (n.HasChildren && n.ChildNodes.Count == 0) n.ChildNodes.AddRange(CreateChildren(n.DataItem, n));
+        }
+
+        public TreeListNode FocusedNode { get { EnsureNodes(); return focused; } }
+        internal void FocusNode(TreeListNode n) { focused = n; }
+        public TreeListNode FindNodeByKeyValue(string key) { EnsureNodes(); TreeListNode n; return key != null && all.TryGetValue(key, out n) ? n : null; }
+        public void RefreshVirtualTree() { roots.Clear(); all.Clear(); built = false; focused = null; }
         public void ExpandAll() { foreach (var n in all.Values) n.Expanded = true; }
         public void CollapseAll() { foreach (var n in all.Values) n.Expanded = false; }
         public List<TreeListNode> GetSelectedNodes() { var l = new List<TreeListNode>(); foreach (var n in all.Values) if (n.Selected) l.Add(n); return l; }
-        public List<TreeListNode> Nodes { get { return roots; } }
-        public TreeListNode RootNode { get { var r = new TreeListNode(null); r.ChildNodes.AddRange(roots); return r; } }
+        public List<TreeListNode> Nodes { get { EnsureNodes(); return roots; } }
+        public TreeListNode RootNode { get { var r = new TreeListNode(null); r.ChildNodes.AddRange(Nodes); return r; } }
         public TreeListSettings Settings { get; } = new TreeListSettings();
         public TreeListStyles Styles { get; } = new TreeListStyles();
         public void ClearNodes() { roots.Clear(); all.Clear(); }
-        internal void FocusNode(TreeListNode n) { FocusedNode = n; }
 
-        List<TreeListNode> CreateChildren(object parentObject, TreeListNode parent, int depth)
+        List<TreeListNode> CreateChildren(object parentObject, TreeListNode parent)
         {
             var list = new List<TreeListNode>();
-            if (VirtualModeCreateChildren == null || depth > 1 && (parent == null || !parent.Expanded)) return list;
+            if (VirtualModeCreateChildren == null) return list;
             var a = new TreeListVirtualModeCreateChildrenEventArgs(parentObject);
             VirtualModeCreateChildren(this, a);
             if (a.Children == null) return list;
@@ -134,7 +165,7 @@ namespace DevExpress.Web.ASPxTreeList
             {
                 var c = new TreeListVirtualModeNodeCreatingEventArgs(child);
                 VirtualModeNodeCreating?.Invoke(this, c);
-                var node = new TreeListNode(Convert.ToString(c.NodeKeyValue)) { DataItem = child, ParentNode = parent, HasChildren = !c.IsLeaf, Owner = this };
+                var node = new TreeListNode(Convert.ToString(c.NodeKeyValue ?? child)) { DataItem = child, ParentNode = parent, HasChildren = !c.IsLeaf, Owner = this };
                 foreach (var kv in c.values) node[kv.Key] = kv.Value;
                 all[node.Key] = node;
                 VirtualModeNodeCreated?.Invoke(this, new TreeListVirtualNodeEventArgs(node, child));
@@ -143,25 +174,34 @@ namespace DevExpress.Web.ASPxTreeList
             return list;
         }
 
-        protected override void OnPreRender(EventArgs e)
+        public bool LoadPostData(string postDataKey, System.Collections.Specialized.NameValueCollection postCollection)
         {
-            if (roots.Count == 0) roots.AddRange(CreateChildren(null, null, 0));
-            base.OnPreRender(e);
+            string v = postCollection[UniqueID];
+            if (!string.IsNullOrEmpty(v)) postedPath = v.Split('|');
+            return false;
         }
+        public void RaisePostDataChangedEvent() { }
 
         public void RaisePostBackEvent(string eventArgument)
         {
-            if (eventArgument != null && eventArgument.StartsWith("FOCUS|"))
-            {
-                if (roots.Count == 0) roots.AddRange(CreateChildren(null, null, 0));
-                FocusedNode = FindNodeByKeyValue(eventArgument.Substring(6));
-                if (FocusedNode != null && FocusedNode.HasChildren) { FocusedNode.Expanded = true; FocusedNode.ChildNodes.AddRange(CreateChildren(FocusedNode.DataItem, FocusedNode, 2)); }
-                FocusedNodeChanged?.Invoke(this, EventArgs.Empty);
-            }
+            if (eventArgument == "FOCUS") FocusedNodeChanged?.Invoke(this, EventArgs.Empty);
             else CustomCallback?.Invoke(this, new TreeListCustomCallbackEventArgs(eventArgument));
         }
 
-        protected override void RenderContents(HtmlTextWriter writer) { RenderNodes(writer, roots); }
+        protected override void OnPreRender(EventArgs e) { EnsureNodes(); base.OnPreRender(e); if (Page != null) Page.RegisterRequiresPostBack(this); }
+
+        string Path(TreeListNode n) { var keys = new List<string>(); for (var p = n; p != null; p = p.ParentNode) keys.Add(p.Key); return string.Join("|", keys); }
+
+        protected override void RenderContents(HtmlTextWriter writer)
+        {
+            writer.AddAttribute(HtmlTextWriterAttribute.Type, "hidden");
+            writer.AddAttribute(HtmlTextWriterAttribute.Name, UniqueID);
+            writer.AddAttribute(HtmlTextWriterAttribute.Id, ClientID + "_FK");
+            writer.AddAttribute(HtmlTextWriterAttribute.Value, focused == null ? "" : Path(focused));
+            writer.RenderBeginTag(HtmlTextWriterTag.Input);
+            writer.RenderEndTag();
+            RenderNodes(writer, roots);
+        }
         void RenderNodes(HtmlTextWriter w, List<TreeListNode> nodes)
         {
             w.RenderBeginTag(HtmlTextWriterTag.Ul);
@@ -170,14 +210,21 @@ namespace DevExpress.Web.ASPxTreeList
                 var row = new TableRow();
                 HtmlRowPrepared?.Invoke(this, new TreeListHtmlRowEventArgs(n, row));
                 w.AddAttribute("data-key", n.Key);
+                if (n == focused) w.AddAttribute(HtmlTextWriterAttribute.Class, "dxtlFocusedNode");
                 w.RenderBeginTag(HtmlTextWriterTag.Li);
-                w.AddAttribute(HtmlTextWriterAttribute.Href, Page.ClientScript.GetPostBackClientHyperlink(this, "FOCUS|" + n.Key));
+                string handler = ClientSideEvents.FocusedNodeChanged;
+                string post = Page.ClientScript.GetPostBackEventReference(this, "FOCUS");
+                string click = "document.getElementById('" + ClientID + "_FK').value='" + Path(n).Replace("'", "\\'") + "';"
+                    + (string.IsNullOrEmpty(handler) ? post : "(" + handler + ")(this, {});") + "return false;";
+                w.AddAttribute(HtmlTextWriterAttribute.Href, "#");
+                w.AddAttribute(HtmlTextWriterAttribute.Onclick, click);
                 w.RenderBeginTag(HtmlTextWriterTag.A);
                 object text = Columns.Count > 0 ? n[Columns[0].FieldName] : null;
+                if (text == null) foreach (var key in new[] { "NAME", "NODETEXT", "TEXT" }) if (n[key] != null) { text = n[key]; break; }
                 if (text == null) foreach (var v in n.values.Values) { text = v; break; }
                 w.WriteEncodedText(Convert.ToString(text ?? n.Key));
                 w.RenderEndTag();
-                if (n.ChildNodes.Count > 0) RenderNodes(w, n.ChildNodes);
+                if (n.ChildNodes.Count > 0 && n.Expanded) RenderNodes(w, n.ChildNodes);
                 w.RenderEndTag();
             }
             w.RenderEndTag();
