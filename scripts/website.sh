@@ -17,7 +17,7 @@ fcgi=$((port + 1000))
 stop() {
   # the FastCGI server runs in a process group of its own (xvfb-run, Xvfb, mono): the group is ended
   [ -f "$site.pid" ] && { kill -- "-$(cat "$site.pid")" 2>/dev/null || true; }
-  for p in "$site.pid" "$site-nginx.pid"; do [ -f "$p" ] && { kill "$(cat "$p")" 2>/dev/null || true; }; rm -f "$p"; done
+  for p in "$site.pid" "$site-nginx.pid" "$site-fileserver.pid"; do [ -f "$p" ] && { kill "$(cat "$p")" 2>/dev/null || true; }; rm -f "$p"; done
   return 0
 }
 if [ "$1" = "stop" ]; then stop; exit 0; fi

@@ -1,0 +1,73 @@
+using System;
+using System.Data.SqlClient;
+using System.Diagnostics;
+using System.IO;
+using System.Net;
+using System.Net.Sockets;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>Deploys and starts the site on free ports through scripts/website.sh (its own SQL Server stand-in and
+    /// data folder), then adds the rows the tests read: web access for the administrator, a user with a stored
+    /// password, a cabinet with a file.</summary>
+    public sealed class SiteFixture : IDisposable
+    {
+        public readonly string Url;
+        readonly string root, site, data;
+        readonly int sqlPort, port;
+
+        static int FreePort() { var l = new TcpListener(IPAddress.Loopback, 0); l.Start(); int p = ((IPEndPoint)l.LocalEndpoint).Port; l.Stop(); return p; }
+
+        public SiteFixture()
+        {
+            var dir = AppDomain.CurrentDomain.BaseDirectory.TrimEnd('/', '\\');
+            while (!File.Exists(Path.Combine(dir, "scripts", "website.sh"))) dir = Path.GetDirectoryName(dir);
+            root = dir;
+            string tmp = Path.Combine(Path.GetTempPath(), "evlavia-tests-" + Guid.NewGuid().ToString("N"));
+            site = tmp + "-site"; data = tmp + "-db";
+            sqlPort = FreePort();
+            do port = FreePort(); while (port + 1000 > 65535);
+            Run("start");
+            Url = "http://127.0.0.1:" + port + "/";
+            using (var c = new SqlConnection("Data Source=127.0.0.1," + sqlPort + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
+            {
+                c.Open();
+                foreach (string sql in new[] {
+                    "UPDATE USERMASTER SET ALLOWWEBACCESS = 1 WHERE USERID = 'UR0001'",
+                    "INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) VALUES ('UR0002', 'CLERK', 'stored-password', 'N', 1, 0, 0, 0, 1)",
+                    "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERDESC, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('FD00000001', 'Contracts', 'Cabinet of contracts', '0', GETDATE(), GETDATE(), 'UR0001', 1, 1, 'N')",
+                    "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, FILEDELETEFLAG) VALUES ('FL00000001', 'offer.txt', 'Offer', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 'N')" })
+                    new SqlCommand(sql, c).ExecuteNonQuery();
+            }
+        }
+
+        void Run(string command)
+        {
+            var psi = new ProcessStartInfo("bash", "\"" + Path.Combine(root, "scripts", "website.sh") + "\" " + command) { UseShellExecute = false, RedirectStandardOutput = true, RedirectStandardError = true };
+            psi.EnvironmentVariables["EVLAVIA_PORT"] = port.ToString();
+            psi.EnvironmentVariables["EVLAVIA_SITE"] = site;
+            psi.EnvironmentVariables["SQLSTANDIN_PORT"] = sqlPort.ToString();
+            psi.EnvironmentVariables["SQLSTANDIN_DATA"] = data;
+            psi.EnvironmentVariables["MONO_REGISTRY_PATH"] = data + "-registry";
+            using (var p = Process.Start(psi))
+            {
+                string output = p.StandardOutput.ReadToEnd() + p.StandardError.ReadToEnd();
+                p.WaitForExit();
+                if (p.ExitCode != 0 && command == "start") throw new InvalidOperationException("the site did not start: " + output);
+            }
+        }
+
+        public void Dispose()
+        {
+            Run("stop");
+            var psi = new ProcessStartInfo("bash", "\"" + Path.Combine(root, "scripts", "sqlserver.sh") + "\" stop") { UseShellExecute = false };
+            psi.EnvironmentVariables["SQLSTANDIN_DATA"] = data;
+            psi.EnvironmentVariables["SQLSTANDIN_PORT"] = sqlPort.ToString();
+            using (var p = Process.Start(psi)) p.WaitForExit();
+        }
+    }
+
+    [CollectionDefinition("site")]
+    public class SiteCollection : ICollectionFixture<SiteFixture> { }
+}

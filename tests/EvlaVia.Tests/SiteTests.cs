@@ -1,0 +1,62 @@
+using System.Collections.Generic;
+using System.Net;
+using System.Net.Http;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>The site over HTTP: the login page, then the explorer with the repository's cabinets and files.</summary>
+    [Collection("site")]
+    public class SiteTests
+    {
+        readonly SiteFixture site;
+        readonly HttpClient http;
+        public SiteTests(SiteFixture site)
+        {
+            this.site = site;
+            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer(), AllowAutoRedirect = false }) { Timeout = System.TimeSpan.FromMinutes(5) };
+            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");   // the explorer reads the browser's name
+        }
+
+        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
+
+        HttpResponseMessage Post(string page, string html, Dictionary<string, string> values)
+        {
+            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
+            return http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result;
+        }
+
+        HttpResponseMessage Login(string user, string password)
+        {
+            string page = http.GetStringAsync(site.Url + "Default.aspx").Result;
+            return Post("Default.aspx", page, new Dictionary<string, string> { { "txtUserName", user }, { "txtPassword", password }, { "btnLogin", "Login" } });
+        }
+
+        [Fact]
+        public void LoginRefusesAWrongPasswordWithTheCodesMessage()
+        {
+            // CLERK's stored password is not what the typed one encrypts to, so he stays on the login page
+            HttpResponseMessage r = Login("CLERK", "wrong");
+            Assert.Equal(HttpStatusCode.OK, r.StatusCode);
+            Assert.Contains("Invalid user name or password.", WebUtility.HtmlDecode(r.Content.ReadAsStringAsync().Result));
+            Assert.Contains("Invalid user name or password.", WebUtility.HtmlDecode(Login("NOBODY", "x").Content.ReadAsStringAsync().Result));
+        }
+
+        [Fact]
+        public void AdminLogsInAndTheExplorerListsCabinetsAndFiles()
+        {
+            HttpResponseMessage r = Login("ADMIN", "x");
+            Assert.Equal(HttpStatusCode.Found, r.StatusCode);
+            Assert.EndsWith("Main.aspx", r.Headers.Location.ToString());
+            string main = http.GetStringAsync(site.Url + "Main.aspx").Result;
+            Assert.Contains("data-key=\"0\"", main);
+            // a click on the documents root lists the cabinets, a click on the cabinet its files
+            string root = Post("Main.aspx", main, new Dictionary<string, string> { { "__EVENTTARGET", "" }, { "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##" }, { "TreeMain", "0" } }).Content.ReadAsStringAsync().Result;
+            Assert.Contains("data-key=\"FD00000001\"", root);
+            Assert.Matches("<td[^>]*>Contracts</td>", root);
+            string cabinet = Post("Main.aspx", root, new Dictionary<string, string> { { "__EVENTTARGET", "" }, { "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##" }, { "TreeMain", "FD00000001|0" } }).Content.ReadAsStringAsync().Result;
+            Assert.Matches("<td[^>]*>offer.txt</td>", cabinet);
+        }
+    }
+}
