@@ -1,10 +1,18 @@
 // The REST service's host factory for Mono: Mono's WCF leaves ServiceHostFactory.CreateServiceHost(string, Uri[])
 // (the form its .svc handler calls) unimplemented, and it binds endpoints at one address only when they share one
 // binding instance; this WebServiceHostFactory names the service's type from the .svc file's Service attribute, has
-// the framework's WebServiceHostFactory make the host and gives it one web endpoint (one shared WebHttpBinding) for
-// each service contract the service implements.
+// the framework's WebServiceHostFactory make the host and gives it one web endpoint for the contract that inherits
+// all the service's contracts (RESTMelranex.IMelranexAPI). Mono cannot write a SOAP fault through the web encoder (it throws
+// "The namespace '' is not defined" and ends the process), so an error handler writes an operation's unhandled
+// exception to the server's log and answers 500 with its message in an <Error> element.
 using System;
+using System.Collections.ObjectModel;
+using System.Net;
 using System.ServiceModel;
+using System.ServiceModel.Channels;
+using System.ServiceModel.Description;
+using System.ServiceModel.Dispatcher;
+using System.Xml;
 
 namespace EvlaVia
 {
@@ -15,10 +23,42 @@ namespace EvlaVia
             Type service = Type.GetType(constructorString + ", " + typeof(RESTMelranex.Melranex).Assembly.FullName, true);
             var host = (ServiceHost)CreateServiceHost(service, baseAddresses);
             var binding = new WebHttpBinding { MaxReceivedMessageSize = 31457280 };
-            foreach (Type contract in service.GetInterfaces())
-                if (contract.GetCustomAttributes(typeof(ServiceContractAttribute), false).Length > 0)
-                    host.AddServiceEndpoint(contract, binding, "");
+            host.AddServiceEndpoint(typeof(RESTMelranex.IMelranexAPI), binding, "");
+            host.Description.Behaviors.Add(new PlainErrors());
             return host;
+        }
+
+        class PlainErrors : IServiceBehavior, IErrorHandler
+        {
+            public void AddBindingParameters(ServiceDescription d, ServiceHostBase h, Collection<ServiceEndpoint> e, BindingParameterCollection p) { }
+            public void Validate(ServiceDescription d, ServiceHostBase h) { }
+            public void ApplyDispatchBehavior(ServiceDescription d, ServiceHostBase h)
+            {
+                foreach (ChannelDispatcherBase b in h.ChannelDispatchers)
+                    if (b is ChannelDispatcher cd) { cd.ErrorHandlers.Clear(); cd.ErrorHandlers.Add(this); }
+            }
+            public bool HandleError(Exception error) { return true; }
+            public void ProvideFault(Exception error, MessageVersion version, ref Message fault)
+            {
+                Console.Error.WriteLine("MelranexAPI: " + error);
+                fault = Message.CreateMessage(version, null, new ErrorText(error.Message));
+                fault.Properties.Add(WebBodyFormatMessageProperty.Name, new WebBodyFormatMessageProperty(WebContentFormat.Xml));
+                var http = new HttpResponseMessageProperty { StatusCode = HttpStatusCode.InternalServerError };
+                http.Headers[HttpResponseHeader.ContentType] = "application/xml; charset=utf-8";
+                fault.Properties.Add(HttpResponseMessageProperty.Name, http);
+            }
+        }
+
+        class ErrorText : BodyWriter
+        {
+            readonly string text;
+            public ErrorText(string text) : base(true) { this.text = text ?? ""; }
+            protected override void OnWriteBodyContents(XmlDictionaryWriter writer)
+            {
+                writer.WriteStartElement("Error");
+                writer.WriteString(text);
+                writer.WriteEndElement();
+            }
         }
     }
 }

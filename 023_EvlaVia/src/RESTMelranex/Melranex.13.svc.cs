@@ -662,7 +662,7 @@ namespace RESTMelranex
             finally
             {
                 ResponseFormat = System.ServiceModel.Web.WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
-                System.ServiceModel.Web.WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
+                WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
             }
         }
 
@@ -756,7 +756,7 @@ namespace RESTMelranex
             finally
             {
                 ResponseFormat = System.ServiceModel.Web.WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
-                System.ServiceModel.Web.WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
+                WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
             }
         }
         #endregion
@@ -867,7 +867,7 @@ namespace RESTMelranex
             finally
             {
                 ResponseFormat = System.ServiceModel.Web.WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
-                System.ServiceModel.Web.WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
+                WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
             }
         }
         #endregion

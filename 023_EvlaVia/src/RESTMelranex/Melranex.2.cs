@@ -104,7 +104,7 @@ namespace RESTMelranex
                 // validation returns, so the reply format always follows the request's "Format"
                 // query parameter.
                 ResponseFormat = System.ServiceModel.Web.WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
-                System.ServiceModel.Web.WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
+                WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
             }
 
         }
@@ -168,7 +168,7 @@ namespace RESTMelranex
             finally
             {
                 ResponseFormat = System.ServiceModel.Web.WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
-                System.ServiceModel.Web.WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
+                WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
             }
 
         }
@@ -382,7 +382,7 @@ namespace RESTMelranex
             finally
             {
                 ResponseFormat = System.ServiceModel.Web.WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
-                System.ServiceModel.Web.WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
+                WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
             }
         }
         #endregion

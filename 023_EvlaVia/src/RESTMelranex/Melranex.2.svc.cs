@@ -511,7 +511,7 @@ namespace RESTMelranex
             finally
             {
                 ResponseFormat = System.ServiceModel.Web.WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
-                System.ServiceModel.Web.WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
+                WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
             }
         }
 
@@ -713,7 +713,7 @@ namespace RESTMelranex
             finally
             {
                 ResponseFormat = System.ServiceModel.Web.WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
-                System.ServiceModel.Web.WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
+                WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
             }
         }
         
@@ -892,7 +892,7 @@ namespace RESTMelranex
             finally
             {
                 ResponseFormat = System.ServiceModel.Web.WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
-                System.ServiceModel.Web.WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
+                WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
             }
         }
     }
