@@ -10,7 +10,7 @@ namespace EvlaVia.Tests
 {
     /// <summary>Deploys and starts the site on free ports through scripts/website.sh (its own SQL Server stand-in and
     /// data folder), then adds the rows the tests read: web access for the administrator, a user with a stored
-    /// password, a cabinet with a file.</summary>
+    /// password, a cabinet with a file ("hello"), and the test hook ApiToken.ashx.</summary>
     public sealed class SiteFixture : IDisposable
     {
         public readonly string Url;
@@ -37,9 +37,11 @@ namespace EvlaVia.Tests
                     "UPDATE USERMASTER SET ALLOWWEBACCESS = 1 WHERE USERID = 'UR0001'",
                     "INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) VALUES ('UR0002', 'CLERK', 'stored-password', 'N', 1, 0, 0, 0, 1)",
                     "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERDESC, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('FD00000001', 'Contracts', 'Cabinet of contracts', '0', GETDATE(), GETDATE(), 'UR0001', 1, 1, 'N')",
-                    "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, FILEDELETEFLAG) VALUES ('FL00000001', 'offer.txt', 'Offer', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 'N')" })
+                    "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000001', 'offer.txt', 'Offer', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x68656C6C6F, 'N')" })
                     new SqlCommand(sql, c).ExecuteNonQuery();
             }
+            // the test hook that hands out REST API tokens (tests/EvlaVia.Tests/site/ApiToken.ashx)
+            File.Copy(Path.Combine(root, "tests", "EvlaVia.Tests", "site", "ApiToken.ashx"), Path.Combine(site, "ApiToken.ashx"), true);
         }
 
         void Run(string command)
