@@ -2,7 +2,11 @@
 <%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
 <%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web.ASPxTreeList" TagPrefix="dxtl" %>
 <%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web.ASPxScheduler" TagPrefix="dxs" %>
-<%@ Register Assembly="EvlaVia" Namespace="EvlaVia.Controls" TagPrefix="uc" %>
+<%@ Register Src="~/Controls/XLSViewer.ascx" TagName="XLSViewer" TagPrefix="uc" %>
+<%@ Register Src="~/Controls/RTFViewerNew.ascx" TagName="RTFViewerNew" TagPrefix="uc" %>
+<%@ Register Src="~/Controls/GDViewer.ascx" TagName="GDViewer" TagPrefix="uc" %>
+<%@ Register Src="~/Controls/dvEmailReader.ascx" TagName="dvEmailReader" TagPrefix="uc" %>
+<%@ Register Src="~/Controls/PDFViewer.ascx" TagName="PDFViewer" TagPrefix="uc" %>
 <%-- The explorer: the controls its code-behind (Main.aspx.cs) declares, in their plainest working markup; the
      tree (cabinets and folders), the file grid, the preview panel and the search box with the events it handles. --%>
 <!DOCTYPE html>
@@ -31,7 +35,7 @@
   <dx:ASPxPanel ID="ASPxPanel1" runat="server" />
   <asp:UpdatePanel ID="UPToolbar" runat="server" UpdateMode="Conditional" OnUnload="UPToolbar_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <asp:ImageButton ID="ImageButton1" runat="server" ImageUrl="~/images/blank.png" />
-  <dx:ASPxMenu ID="ToolbarMain" runat="server" OnItemClick="ToolbarMain_ItemClick" />
+  <dx:ASPxMenu ID="ToolbarMain" runat="server" OnItemClick="ToolbarMain_ItemClick"><Items><dx:MenuItem Name="abttitle" Text="Reports" /><dx:MenuItem Name="TIReport" Text="Report" /><dx:MenuItem Name="TIReportCount" Text="Report count" /><dx:MenuItem Name="TIReportList" Text="Report list" /><dx:MenuItem Name="TICFindDuplicate" Text="Find duplicates" /><dx:MenuItem Name="TIRecycleBin" Text="Recycle bin" /></Items></dx:ASPxMenu>
   <asp:UpdatePanel ID="UPBTNFOLDERSEARCH" runat="server" UpdateMode="Conditional" OnUnload="UPBTNFOLDERSEARCH_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxButtonEdit ID="btnFolderSearch_1" runat="server" />
   <dx:ASPxButtonEdit ID="btnFolderSearch_2" runat="server" />
@@ -54,13 +58,13 @@
   <table><tr><td id="searchsep" runat="server"></td></tr></table>
   <dx:ASPxButton ID="btnAdvanceSearch" runat="server" />
   <dx:ASPxButton ID="btnProfileSearch" runat="server" />
-  <dx:ASPxMenu ID="mnuReport" runat="server" />
+  <dx:ASPxMenu ID="mnuReport" runat="server"><Items><dx:MenuItem Name="abttitleparticipated" Text="Participated" /><dx:MenuItem Name="PReport1" Text="Report 1" /><dx:MenuItem Name="PReport2" Text="Report 2" /><dx:MenuItem Name="PReport3" Text="Report 3" /></Items></dx:ASPxMenu>
   <asp:HiddenField ID="hdnfldsearchin" runat="server" />
   <dx:ASPxLabel ID="lblSearchIn" runat="server" />
   <dx:ASPxButtonEdit ID="btnSearchIn_Main" runat="server" />
   <dx:ASPxMenu ID="mnuExporter" runat="server" />
   <asp:Panel ID="sharelinkToolbar" runat="server"></asp:Panel>
-  <dx:ASPxMenu ID="SharedLinkToolbar" runat="server" />
+  <dx:ASPxMenu ID="SharedLinkToolbar" runat="server"><Items><dx:MenuItem Name="TINEWSL" Text="New shared link" /><dx:MenuItem Name="TIEDITSL" Text="Edit" /><dx:MenuItem Name="TIDELETESL" Text="Delete" /><dx:MenuItem Name="TIEXPIRYSL" Text="Expiry" /><dx:MenuItem Name="TIRESENDSL" Text="Resend" /><dx:MenuItem Name="TIREPORTSL" Text="Report" /><dx:MenuItem Name="TINEWRL" Text="New request link" /><dx:MenuItem Name="TINEWSR" Text="New signature request" /><dx:MenuItem Name="TISUMMARYSR" Text="Summary" /><dx:MenuItem Name="TICANCELREQSR" Text="Cancel request" /><dx:MenuItem Name="TISIGNCERT" Text="Signing certificate" /></Items></dx:ASPxMenu>
   <dx:ASPxButton ID="btnShowHideLink" runat="server" />
   <dx:ASPxLabel ID="lblSR" runat="server" />
   <dx:ASPxComboBox ID="cmbSR" runat="server" />
@@ -102,7 +106,7 @@
   <dx:ASPxLabel ID="stbarLic" runat="server" />
   <dx:ASPxLabel ID="stbarUser" runat="server" />
   <dx:ASPxCallbackPanel ID="cbPnlMenu" runat="server" />
-  <dx:ASPxPopupMenu ID="ContextMenuMainGrid" runat="server" />
+  <dx:ASPxPopupMenu ID="ContextMenuMainGrid" runat="server"><Items><dx:MenuItem Name="EmailTemplate" Text="Email template" /></Items></dx:ASPxPopupMenu>
   <dx:ASPxPopupMenu ID="ContextMenuWFGrid" runat="server" />
   <dx:ASPxPopupMenu ID="MnuWFAttachement" runat="server" />
   <dx:ASPxPopupMenu ID="ContextMenuShareLink" runat="server" />

@@ -67,7 +67,7 @@ namespace DevExpress.Web
             var text = Columns.OfType<GridViewDataColumn>().FirstOrDefault();
             for (int i = 0; i < GridView.VisibleRowCount; i++)
             {
-                object key = GridView.GetRowValues(i, KeyFieldName);
+                object key = string.IsNullOrEmpty(KeyFieldName) ? (object)i : GridView.GetRowValues(i, KeyFieldName);
                 writer.AddAttribute(HtmlTextWriterAttribute.Value, Convert.ToString(key));
                 if (Convert.ToString(key) == Convert.ToString(Value)) writer.AddAttribute(HtmlTextWriterAttribute.Selected, "selected");
                 writer.RenderBeginTag(HtmlTextWriterTag.Option);
