@@ -35,7 +35,7 @@
   <dx:ASPxPanel ID="ASPxPanel1" runat="server" />
   <asp:UpdatePanel ID="UPToolbar" runat="server" UpdateMode="Conditional" OnUnload="UPToolbar_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <asp:ImageButton ID="ImageButton1" runat="server" ImageUrl="~/images/blank.png" />
-  <dx:ASPxMenu ID="ToolbarMain" runat="server" OnItemClick="ToolbarMain_ItemClick"><Items><dx:MenuItem Name="abttitle" Text="Reports" /><dx:MenuItem Name="TIReport" Text="Report" /><dx:MenuItem Name="TIReportCount" Text="Report count" /><dx:MenuItem Name="TIReportList" Text="Report list" /><dx:MenuItem Name="TICFindDuplicate" Text="Find duplicates" /><dx:MenuItem Name="TIRecycleBin" Text="Recycle bin" /></Items></dx:ASPxMenu>
+  <dx:ASPxMenu ID="ToolbarMain" runat="server" OnItemClick="ToolbarMain_ItemClick"><Items><dx:MenuItem Name="TINew" Text="New"><Items><dx:MenuItem Name="TIEForms" Text="E-forms" /></Items></dx:MenuItem><dx:MenuItem Name="TIAdmin" Text="Admin"><Items><dx:MenuItem Name="TIEforms" Text="E-forms" /><dx:MenuItem Name="TIEmailSender" Text="Email sender" /></Items></dx:MenuItem><dx:MenuItem Name="abttitle" Text="Reports" /><dx:MenuItem Name="TIReport" Text="Report" /><dx:MenuItem Name="TIReportCount" Text="Report count" /><dx:MenuItem Name="TIReportList" Text="Report list" /><dx:MenuItem Name="TICFindDuplicate" Text="Find duplicates" /><dx:MenuItem Name="TIRecycleBin" Text="Recycle bin" /></Items></dx:ASPxMenu>
   <asp:UpdatePanel ID="UPBTNFOLDERSEARCH" runat="server" UpdateMode="Conditional" OnUnload="UPBTNFOLDERSEARCH_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxButtonEdit ID="btnFolderSearch_1" runat="server" />
   <dx:ASPxButtonEdit ID="btnFolderSearch_2" runat="server" />
@@ -106,7 +106,7 @@
   <dx:ASPxLabel ID="stbarLic" runat="server" />
   <dx:ASPxLabel ID="stbarUser" runat="server" />
   <dx:ASPxCallbackPanel ID="cbPnlMenu" runat="server" />
-  <dx:ASPxPopupMenu ID="ContextMenuMainGrid" runat="server"><Items><dx:MenuItem Name="EmailTemplate" Text="Email template" /></Items></dx:ASPxPopupMenu>
+  <dx:ASPxPopupMenu ID="ContextMenuMainGrid" runat="server"><Items><dx:MenuItem Name="DocumentStatus" Text="Status" /><dx:MenuItem Name="EmailTemplate" Text="Email template" /></Items></dx:ASPxPopupMenu>
   <dx:ASPxPopupMenu ID="ContextMenuWFGrid" runat="server" />
   <dx:ASPxPopupMenu ID="MnuWFAttachement" runat="server" />
   <dx:ASPxPopupMenu ID="ContextMenuShareLink" runat="server" />

@@ -80,11 +80,12 @@ namespace DBOperation
             blnTran = false;
         }
 
+        /// <summary>Closes the connection and frees the last command; the object stays usable (the web client's
+        /// explorer goes on with its page's instance after a helper disposed it).</summary>
         public void Dispose()
         {
             closeConnection();
             sqlcmd?.Dispose();
-            sqlcon?.Dispose();
         }
 
         public void BeginTran()
