@@ -156,6 +156,8 @@ Public Enum WFTriggerType
     ProfileTrigger = 3
     API = 4
     BackToBack = 5
+    ''' <summary>A workflow the user starts himself (023 WFInitiate).</summary>
+    [NEW] = Manual
 End Enum
 
 Public Enum WFRemindUnit

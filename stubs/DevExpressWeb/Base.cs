@@ -17,6 +17,7 @@ namespace DevExpress.Web
         public string EndCallback { get { return this["EndCallback"]; } set { this["EndCallback"] = value; } }
         public string CheckedChanged { get { return this["CheckedChanged"]; } set { this["CheckedChanged"] = value; } }
         public string ItemClick { get { return this["ItemClick"]; } set { this["ItemClick"] = value; } }
+        public string ItemMouseOver { get { return this["ItemMouseOver"]; } set { this["ItemMouseOver"] = value; } }
         public string KeyPress { get { return this["KeyPress"]; } set { this["KeyPress"] = value; } }
         public string KeyDown { get { return this["KeyDown"]; } set { this["KeyDown"] = value; } }
         public string LostFocus { get { return this["LostFocus"]; } set { this["LostFocus"] = value; } }

@@ -302,10 +302,13 @@ namespace DevExpress.Web
         internal void RaiseCallback(string parameter) { Callback?.Invoke(this, new CallbackEventArgsBase(parameter)); }
     }
 
+    /// <summary>The selected items of a list.</summary>
+    public class SelectedItemCollection : List<ListEditItem> { public SelectedItemCollection(IEnumerable<ListEditItem> items) : base(items) { } }
+
     public class ASPxListBox : ASPxListEdit
     {
         public ListEditSelectionMode SelectionMode { get; set; }
-        public List<ListEditItem> SelectedItems { get { return Items.Where(i => i.Selected || Convert.ToString(i.Value) == Convert.ToString(Value)).ToList(); } }
+        public SelectedItemCollection SelectedItems { get { return new SelectedItemCollection(Items.Where(i => i.Selected || Convert.ToString(i.Value) == Convert.ToString(Value))); } }
         public List<object> SelectedValues { get { return SelectedItems.Select(i => i.Value).ToList(); } }
         public void UnselectAll() { foreach (var i in Items) i.Selected = false; Value = null; }
         public override bool LoadPostData(string postDataKey, NameValueCollection postCollection)
@@ -346,7 +349,7 @@ namespace DevExpress.Web
     public class ASPxCheckBoxList : ASPxCheckListBase
     {
         protected override string InputType { get { return "checkbox"; } }
-        public List<ListEditItem> SelectedItems { get { return Items.Where(i => i.Selected).ToList(); } }
+        public SelectedItemCollection SelectedItems { get { return new SelectedItemCollection(Items.Where(i => i.Selected)); } }
         public List<object> SelectedValues { get { return SelectedItems.Select(i => i.Value).ToList(); } }
         public void UnselectAll() { foreach (var i in Items) i.Selected = false; }
         public override bool LoadPostData(string postDataKey, NameValueCollection postCollection)

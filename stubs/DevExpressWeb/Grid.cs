@@ -13,7 +13,7 @@ using System.Web.UI.WebControls;
 
 namespace DevExpress.Web
 {
-    public enum GridViewRowType { Data, Group, Header, Filter, Footer, EmptyDataRow, InlineEdit, EditForm, Detail, Preview, PagerRow, Title, EditingErrorRow }
+    public enum GridViewRowType { Data, Group, Header, Filter, Footer, EmptyDataRow, InlineEdit, EditForm, Detail, Preview, PagerRow, Title, EditingErrorRow, PagerEmptyRow }
 
     public class Paddings { public Unit Padding { get; set; } public Unit PaddingLeft { get; set; } public Unit PaddingRight { get; set; } public Unit PaddingTop { get; set; } public Unit PaddingBottom { get; set; } }
     public class BorderSettings { public BorderStyle BorderStyle { get; set; } public Unit BorderWidth { get; set; } public System.Drawing.Color BorderColor { get; set; } }
@@ -128,6 +128,7 @@ namespace DevExpress.Web
         internal GridViewSelection(ASPxGridView g) { grid = g; }
         public void SelectRow(int visibleIndex) { rows.Add(visibleIndex); }
         public void UnselectRow(int visibleIndex) { rows.Remove(visibleIndex); }
+        public void SetSelection(int visibleIndex, bool selected) { if (selected) SelectRow(visibleIndex); else UnselectRow(visibleIndex); }
         public void SelectAll() { for (int i = 0; i < grid.VisibleRowCount; i++) rows.Add(i); }
         public void UnselectAll() { rows.Clear(); }
         public bool IsRowSelected(int visibleIndex) { return rows.Contains(visibleIndex); }
@@ -170,7 +171,16 @@ namespace DevExpress.Web
     public delegate void ASPxGridViewTableDataCellEventHandler(object sender, ASPxGridViewTableDataCellEventArgs e);
     public delegate void ASPxGridViewCustomCallbackEventHandler(object sender, ASPxGridViewCustomCallbackEventArgs e);
 
-    public class ASPxGridBase : ASPxWebControl { public ASPxGridBase() : base(HtmlTextWriterTag.Div) { } }
+    public delegate void ASPxGridViewCustomButtonCallbackEventHandler(object sender, ASPxGridViewCustomButtonCallbackEventArgs e);
+
+    /// <summary>What the grids share: rows found by key, the selected rows' values, the row the client scrolls to.</summary>
+    public class ASPxGridBase : ASPxWebControl
+    {
+        public ASPxGridBase() : base(HtmlTextWriterTag.Div) { }
+        public virtual int FindVisibleIndexByKeyValue(object keyValue) { return -1; }
+        public virtual List<object> GetSelectedFieldValues(params string[] fieldNames) { return new List<object>(); }
+        public int ScrollToVisibleIndexOnClient { get; set; } = -1;
+    }
 
     public class ASPxGridView : ASPxGridBase, IPostBackEventHandler
     {
@@ -207,7 +217,7 @@ namespace DevExpress.Web
         public event ASPxGridViewTableRowEventHandler HtmlRowCreated;
         public event ASPxGridViewTableDataCellEventHandler HtmlDataCellPrepared;
         public event ASPxGridViewCustomCallbackEventHandler CustomCallback;
-        public event EventHandler<ASPxGridViewCustomButtonCallbackEventArgs> CustomButtonCallback;
+        public event ASPxGridViewCustomButtonCallbackEventHandler CustomButtonCallback;
         public event EventHandler DataBound;
         public event EventHandler<CustomColumnSortEventArgs> CustomColumnSort;
 
@@ -322,7 +332,7 @@ namespace DevExpress.Web
             for (int i = 0; i < names.Length; i++) values[i] = Field(rows[visibleIndex], names[i]);
             return values;
         }
-        public int FindVisibleIndexByKeyValue(object keyValue)
+        public override int FindVisibleIndexByKeyValue(object keyValue)
         {
             for (int i = 0; i < rows.Count; i++)
                 if (Convert.ToString(Field(rows[i], KeyFieldName)) == Convert.ToString(keyValue)) return i;
@@ -335,7 +345,7 @@ namespace DevExpress.Web
         }
         public object GetRow(int visibleIndex) { return visibleIndex >= 0 && visibleIndex < rows.Count ? rows[visibleIndex] : null; }
         public DataRow GetDataRow(int visibleIndex) { return (GetRow(visibleIndex) as DataRowView)?.Row ?? GetRow(visibleIndex) as DataRow; }
-        public List<object> GetSelectedFieldValues(params string[] fieldNames)
+        public override List<object> GetSelectedFieldValues(params string[] fieldNames)
         {
             var list = new List<object>();
             foreach (int i in Selection.rows.OrderBy(x => x)) list.Add(GetRowValues(i, fieldNames));

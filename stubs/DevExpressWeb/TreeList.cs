@@ -61,6 +61,7 @@ namespace DevExpress.Web.ASPxTreeList
         public TreeListCustomNodeSortEventArgs(TreeListNode node1, TreeListNode node2) { Node1 = node1; Node2 = node2; }
         public TreeListNode Node1 { get; }
         public TreeListNode Node2 { get; }
+        public TreeListDataColumn Column { get; set; }
         public int Result { get; set; }
         public bool Handled { get; set; }
     }

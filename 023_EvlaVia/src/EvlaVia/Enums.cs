@@ -29,7 +29,8 @@ namespace EvlaVia
         AddNotes,
         TaskForwarded,
         DueDateChanged,
-        NewForwardedTask
+        NewForwardedTask,
+        Updated = ChangeTask
     }
     public struct TaskAlert
     {
@@ -66,7 +67,7 @@ namespace EvlaVia
         /// </summary>
         Processing,DigiSign
     }
-    public enum ViewerType { Unknown, RTF, SpreadSheet, PDF, Email }
+    public enum ViewerType { Unknown, RTF, SpreadSheet, PDF, Email, None = Unknown }
     public enum CertifyMethod
     {
         /// <summary>
