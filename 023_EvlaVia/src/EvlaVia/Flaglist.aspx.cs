@@ -51,7 +51,7 @@ namespace EvlaVia
                         if (gdFlag.VisibleRowCount >= 0)
                         {
                             DataRow[] dr = default(DataRow[]);
-                            Flag objFlag = new Flag();
+                            JalraVex.Flag objFlag = new JalraVex.Flag();
                             short retVal = 0;
                             string Flagid = "";
 
