@@ -520,6 +520,16 @@ RETURNS BIT
 AS
 BEGIN
     IF EXISTS (SELECT 1 FROM USERGROUP WHERE GROUPID = 'GR0001' AND USERID = @UID) RETURN 1
+
+-- ==== 023 EvlaVia (Main: the workflow report menus) ====
+
+-- 1 when the user is a manager of some workflow (WFMASTER.MANAGERS: user and group IDs, comma-separated), else 0.
+CREATE FUNCTION DBO.WF_ISUSERWFMANAGER (@UID CHAR(6))
+RETURNS BIT
+AS
+BEGIN
+    IF EXISTS (SELECT 1 FROM WFMASTER WHERE ',' + DBO.WF_GETUSERIDS(MANAGERS, NULL, NULL) + ',' LIKE '%,' + RTRIM(@UID) + ',%')
+        RETURN 1
     RETURN 0
 END
 GO
@@ -549,5 +559,14 @@ BEGIN
         SET @N = @N + 1
     END
     RETURN @NAME
+-- 1 when the user laid out the grid's columns for the folder (FOLDERSETTING rows other than the sort order
+-- 'SO0000'), else 0 (023 ClsGrid).
+CREATE FUNCTION DBO.ISCUSTOMISECOLUMN (@FOLDERID VARCHAR(10), @USERID CHAR(6))
+RETURNS BIT
+AS
+BEGIN
+    IF EXISTS (SELECT 1 FROM FOLDERSETTING WHERE FOLDERID = @FOLDERID AND USERID = @USERID AND PROPERTYID <> 'SO0000')
+        RETURN 1
+    RETURN 0
 END
 GO

@@ -1568,5 +1568,67 @@ GO
 CREATE TABLE CABINETRESTRICTION (
     FOLDERID VARCHAR(10) NOT NULL,
     TEMPLATEID VARCHAR(10) NOT NULL
+-- 023 EvlaVia: a signing in progress (clsSignRequest, the signing pages), under its token.
+CREATE TABLE SIGNREQUEST_TEMPTABLE (
+    TOKEN NVARCHAR(100) NOT NULL,
+    MODE NVARCHAR(20) NULL,
+    FILEIDS NVARCHAR(MAX) NULL,
+    USERID CHAR(6) NULL,
+    RCPTEMAIL NVARCHAR(MAX) NULL,
+    RCPTNAME NVARCHAR(MAX) NULL,
+    RCPTCOLOR NVARCHAR(MAX) NULL,
+    FILENAMES NVARCHAR(MAX) NULL
+)
+GO
+-- 023 EvlaVia: failed sign-ins of a user (the web client's and REST API's login attempts).
+ALTER TABLE USERMASTER ADD FAILEDLOGINATTEMPTS INT NOT NULL DEFAULT 0
+GO
+-- 023 EvlaVia: the session a user is logged in with (SID) and from where (LOGINFROM: 1 desktop, 2 web), cleared at the
+-- site's start and at logout (Main.Application_Start, LogOut_Session).
+ALTER TABLE USERMASTER ADD SID NVARCHAR(100) NULL
+GO
+ALTER TABLE USERMASTER ADD LOGINFROM CHAR(1) NULL
+GO
+ALTER TABLE EXTERNALUSER ADD SID NVARCHAR(100) NULL
+GO
+ALTER TABLE EXTERNALUSER ADD LOGINFROM CHAR(1) NULL
+GO
+-- 023 EvlaVia: a user's grid settings per folder (ClsGrid, Main's sort order): the index columns shown (PROPERTYID,
+-- in ORDERID order) and the sort order (PROPERTYID 'SO0000', SORTORDER); FOLDERID NULL for the user's default.
+CREATE TABLE FOLDERSETTING (
+    FOLDERID VARCHAR(10) NULL,
+    PROPERTYID VARCHAR(6) NOT NULL,
+    ORDERID INT NULL,
+    USERID CHAR(6) NULL,
+    SORTORDER NVARCHAR(MAX) NULL
+)
+GO
+-- 023 EvlaVia: notifications waiting for a user (EVENTSTATUS 'N' new, 'S' shown): the explorer's reminders and
+-- pop-up alerts, the REST API's DV_EventNotification; REFID the task or workflow item it tells of.
+CREATE TABLE EVENTNOTIFICATION (
+    EVENTID BIGINT IDENTITY(1,1) NOT NULL PRIMARY KEY,
+    USERID CHAR(6) NULL,
+    EVENTTYPE NVARCHAR(50) NULL,
+    EVENTTITLE NVARCHAR(500) NULL,
+    EVENTCONTENT NVARCHAR(MAX) NULL,
+    EVENTCOUNT INT NULL,
+    REFID NVARCHAR(50) NULL,
+    EVENTTIME DATETIME NULL,
+    EVENTSTATUS CHAR(1) NOT NULL DEFAULT 'N'
+)
+GO
+-- 023 EvlaVia: 'Y' on the item the user deleted itself (its contents carry only the delete flag): the recycle bin
+-- lists these (RecycleBin, Main's recycle-bin count).
+ALTER TABLE FOLDERSTRUCTURE ADD SELFDELETEFLAG CHAR(1) NULL
+GO
+ALTER TABLE CONTAINER ADD SELFDELETEFLAG CHAR(1) NULL
+GO
+-- 023 EvlaVia: a user's width of a grid column (PROPERTYID: the column's property or standard column id), per client
+-- (LOGINFROM); USERID 'UR0000' holds the defaults (ClsGrid, procedure SETCOLUMNWIDTH).
+CREATE TABLE COLUMNWIDTH (
+    PROPERTYID VARCHAR(50) NOT NULL,
+    COLWIDTH INT NULL,
+    USERID CHAR(6) NOT NULL,
+    LOGINFROM CHAR(1) NULL
 )
 GO

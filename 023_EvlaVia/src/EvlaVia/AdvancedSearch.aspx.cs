@@ -12,7 +12,7 @@ namespace EvlaVia
     using DBOperation;
     using System.IO;
     using System.Linq;
-    using EvlaVia.Resources;
+    using Resources;
     using System.Collections.Generic;
 
     /// <summary>

@@ -1,9 +1,9 @@
-using EvlaVia.Resources;
 using System;
 using System.Data.SqlClient;
 using System.Linq;
 using System.Web;
 
+using Resources;
 
 namespace EvlaVia
 {

@@ -4,7 +4,7 @@ namespace EvlaVia {
     using System.Web.UI;
     using System.Web.UI.WebControls;
     using DevExpress.Web;
-    using EvlaVia.Resources;
+    using Resources;
 
     public partial class ConfigSecurity : Page
     {

@@ -15,18 +15,12 @@ using EvlaVia.Classes;
 using System.Linq;
 using System.ServiceModel;
 using System.Collections;
-using DevExpress.Web.ASPxSpreadsheet.Commands;
 using DevExpress.Web.ASPxSpreadsheet;
 using DevExpress.XtraReports.UI;
 using System.Xml.Serialization;
 using System.IO.Compression;
 using ICSharpCode.SharpZipLib.Zip;
-using EvlaVia.CustomPages;
-using DevExpress.Printing.Native;
-using ObveFen;
 using Newtonsoft.Json;
-using PDFSign;
-using DevExpress.Office.History;
 using System.Drawing.Drawing2D;
 using System.Dynamic;
 using Svg;
@@ -36,6 +30,7 @@ using System.Net.NetworkInformation;
 using System.Runtime.InteropServices.ComTypes;
 using DevExpress.XtraRichEdit.Model;
 using JalraVex;
+using PDFSignDll;
 
 
 
@@ -83,7 +78,7 @@ namespace EvlaVia
                 ip = null;
             byte[] final = Convert.FromBase64String(arr[2].ToString().Replace("data:image/png;base64,", ""));
             byte[] ifinal = Convert.FromBase64String(arr[3].ToString().Replace("data:image/png;base64,", ""));
-            bool imageArray;
+            int imageArray;
             DBOperation.clsSQLDBOperation aDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
             aDB.OpenConnection();
             ArrayList param_name = new ArrayList();

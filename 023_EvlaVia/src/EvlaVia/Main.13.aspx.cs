@@ -12,6 +12,8 @@ using DevExpress.Web;
 using DevExpress.XtraReports.UI;
 using System.IO;
 using System.Security.Cryptography.X509Certificates;
+using PDFSignDll;
+using TextAlign = PDFSignDll.TextAlign;
 
 
 namespace EvlaVia

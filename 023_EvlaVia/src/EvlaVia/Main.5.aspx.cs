@@ -15,12 +15,10 @@ using System.Web.Services;
 using System.Web.SessionState;
 using JalraVex;
 using JalraVex.MelranexUserSettings;
-using Melranex_web;
 using JalraVex.MelranexWorkflow;
 using DevExpress.Spreadsheet;
 using PDFSignDll;
 using GalbeRio;
-using DevExpress.Web.Spreadsheet;
 using EvlaVia.Classes;
 using HiQPdf;
 using System.Data.OleDb;
@@ -39,7 +37,7 @@ namespace EvlaVia
         {
             AdvancedSearch obj1 = new AdvancedSearch();
             string[] parts = SID.Split('#');
-            Search objSearch = new Search();
+            Classes.Search objSearch = new Classes.Search();
             if (parts[0].ToString() == "SS9999")
             {
                 HttpContext.Current.Session["SELECTEDSEARCH"] = "PENDINGRETENTIONRECORDS";
@@ -149,7 +147,7 @@ namespace EvlaVia
                 }
                 else
                 {
-                    int nCurrentStep = new WFInstance(Convert.ToInt16(InstanceID)).CurrentStep;
+                    string nCurrentStep = new WFInstance(Convert.ToInt16(InstanceID)).CurrentStep;
                     WFSteps o_WFSteps = new WFSteps(nCurrentStep);
                     if (o_WFSteps.PREVENTDELEGATE)
                     {

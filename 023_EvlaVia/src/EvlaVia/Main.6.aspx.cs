@@ -11,44 +11,26 @@ using DevExpress.Web;
 using DevExpress.Web.ASPxTreeList;
 using DevExpress.Web.Data;
 using EvlaVia.Classes;
-using dvEmailWrapper;
-using DevExpress.XtraScheduler;
 using TwoFactorAuthNet;
 using QRCoder;
-using DevExpress.Pdf.Native;
-using DevExpress.Data.Filtering;
-using DevExpress.Data.Linq.Helpers;
 using System.Management;
 using System.Net.Sockets;
-using festoDefaultFunction;
-using MelraNexService;
 using DevExpress.Pdf;
 using DevExpress.XtraReports;
 using DevExpress.XtraReports.UI;
 using DevExpress.XtraPrinting;
-using DevExpress.Emf;
 
 using Resources;
 using Hashtable = System.Collections.Hashtable;
 using ArrayList = System.Collections.ArrayList;
 using DevExpress.Utils;
-using DevExpress.Printing;
-using DevExpress.XtraPrinting.Native;
 using JalraVex.MelranexUserSettings;
-using DevExpress.PivotGrid.PrintBuildAPI;
 using DevExpress.XtraPrintingLinks;
-using DevExpress.Utils.About;
 using DevExpress.XtraCharts;
-using DevExpress.DataAccess.Excel;
-using DevExpress.XtraCharts.Wizard;
-using DevExpress.PivotGrid.DataSourceViewOLAP.Parser;
-using DevExpress.XtraPrinting.Drawing;
-using ArchiveFolder = JalraVex.MelranexArchiveFolder.ArchiveFolder;
 using System.Net.Http;
-using DevExpress.Xpo.DB.Helpers;
-using DevExpress.Xpo;
 using DevExpress.XtraEditors;
 using DevExpress.Web.ASPxHtmlEditor;
+using DBOperation;
 
 namespace EvlaVia
 {
@@ -81,7 +63,7 @@ namespace EvlaVia
                 {
                     if (btnSearchMain.Text.Trim() != "")
                     {
-                        Search objSearch = new Search() { blnquicksearch = true };
+                        Classes.Search objSearch = new Classes.Search() { blnquicksearch = true };
 
                         DataSet dsSaveSearchTable = objSearch.CreateSaveSearch();
 

@@ -4,8 +4,6 @@ using System.Web.UI;
 using System.Web.UI.WebControls;
 using DevExpress.Web;
 using DevExpress.Utils;
-using DataBinding.Code.DataBase;
-using DataBinding.Code;
 using DBOperation;
 using System.Configuration;
 using System.Net.Mail;
@@ -15,6 +13,7 @@ using System.DirectoryServices;
 using PDFSignDll;
 using JalraVex;
 using System.Net.Security;
+using MelranexUserSettings = JalraVex.MelranexUserSettings;
 namespace EvlaVia
 {
     public partial class PopupAlert : System.Web.UI.Page

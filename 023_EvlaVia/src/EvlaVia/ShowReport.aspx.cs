@@ -1,11 +1,9 @@
-using DevExpress.Pdf.Native;
 using DevExpress.Utils;
 using DevExpress.Web;
 using DevExpress.Web.Data;
 using DevExpress.XtraCharts.Web;
 using DevExpress.XtraPrinting;
 using DevExpress.XtraPrintingLinks;
-using DvBLL;
 using System;
 using System.Collections.Generic;
 using System.Data;

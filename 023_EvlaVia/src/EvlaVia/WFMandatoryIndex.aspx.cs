@@ -12,13 +12,9 @@ using System.Xml.XPath;
 using System.Xml.Xsl;
 using JalraVex;
 using JalraVex.MelranexWorkflow;
-using JalraVex.MelranexDashboard;
 using System.Data.SqlClient;
 using DevExpress.Web;
 using DevExpress.Data;
-using DevExpress.Xpo;
-using DevExpress.Web.Rendering;
-using DevExpress.Web.Bootstrap;
 using System.Security.Principal;
 using System.IdentityModel.Tokens;
 using System.Net.Security;
@@ -28,7 +24,6 @@ using DBOperation;
 using System.Runtime.InteropServices.ComTypes;
 using System.Web.Hosting;
 using JalraVex.ProfileIndex;
-using DVPublicLibrary;
 
 
 namespace EvlaVia

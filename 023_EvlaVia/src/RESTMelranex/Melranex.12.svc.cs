@@ -14,7 +14,6 @@ using System.Xml.Serialization;
 using HiQPdf;
 using System.Threading.Tasks;
 using JalraVex;
-using DevExpress.CodeParser;
 using System.Dynamic;
 
 namespace RESTMelranex
@@ -487,7 +486,7 @@ namespace RESTMelranex
                 mainmodule.ConnectionString = connStr;
 
                 
-                DataSet SearchResult = Task.Run(async () => { return await objsearch.SetSearchQueryFromDB(); }).GetAwaiter().GetResult();
+                DataSet SearchResult = objsearch.SetSearchQueryFromDB();
                 mainmodule.CloseConnection();
 
                 int TableIndex;

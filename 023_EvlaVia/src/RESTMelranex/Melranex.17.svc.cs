@@ -14,16 +14,14 @@ using System.Web;
 
 using ICSharpCode.SharpZipLib.Core;
 using ICSharpCode.SharpZipLib.Zip;
-using MelranexWorkflow;
+using JalraVex.MelranexWorkflow;
 using JalraVex;
 
 using System.ServiceModel;
 using System.ServiceModel.Channels;
 
 using System.ServiceModel.Web;
-using DevExpress.Data.Async.Helpers;
 
-using MelraNexAPI;
 
 using TwoFactorAuthNet;
 namespace RESTMelranex

@@ -102,7 +102,7 @@ namespace DevExpress.XtraRichEdit.API.Native
         IEnumerator IEnumerable.GetEnumerator() { return items.GetEnumerator(); }
     }
 
-    public class SubDocument
+    public partial class SubDocument
     {
         readonly Func<string> getText; readonly Action<string> setText;
 
@@ -179,8 +179,8 @@ namespace DevExpress.XtraRichEdit.API.Native
         public SectionPage Page { get; } = new SectionPage();
         public bool DifferentFirstPage { get; set; }
         public bool HasFooter(HeaderFooterType type) { return parts.ContainsKey("F" + type); }
-        public SubDocument BeginUpdateFooter(HeaderFooterType type) { return Part("F" + type); }
-        public SubDocument BeginUpdateHeader(HeaderFooterType type) { return Part("H" + type); }
+        public SubDocument BeginUpdateFooter(HeaderFooterType type = HeaderFooterType.Primary) { return Part("F" + type); }
+        public SubDocument BeginUpdateHeader(HeaderFooterType type = HeaderFooterType.Primary) { return Part("H" + type); }
         public void EndUpdateFooter(SubDocument document) { }
         public void EndUpdateHeader(SubDocument document) { }
         SubDocument Part(string key) { if (!parts.TryGetValue(key, out var d)) parts[key] = d = new SubDocument(); return d; }
@@ -193,7 +193,7 @@ namespace DevExpress.XtraRichEdit.API.Native
         public object this[string name] { get { return items.TryGetValue(name, out var v) ? v : null; } set { items[name] = value; } }
     }
 
-    public class Document : SubDocument
+    public partial class Document : SubDocument
     {
         readonly Func<string> getRtf; readonly Action<string> setRtf;
         readonly Func<int> getCaret; readonly Action<int> setCaret; readonly Func<int> getSelLength; readonly Action<int, int> select;

@@ -7,11 +7,10 @@ namespace EvlaVia.eForms
     using System.Web;
     using System.Web.UI;
     using System.Drawing;
-    using JalraVex.eForm;
     using DBOperation = DBOperation.clsSQLDBOperation;
     using DevExpress.Web;
     using DevExpress.XtraPrinting.BarCode;
-    using Common = GalbeRio.ModMain;
+    using Common = EvlaVia.Common;
 
     public partial class Reports : Page
     {
