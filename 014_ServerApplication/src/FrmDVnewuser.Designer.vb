@@ -21,6 +21,8 @@ Partial Class FrmDVnewuser
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FrmDVnewuser))
         Me.DvUserControl1 = New DVUser.DVUserControl()
+        Me.btnSave = New DevExpress.XtraEditors.SimpleButton()
+        Me.btnCancel = New DevExpress.XtraEditors.SimpleButton()
         Me.SuspendLayout()
         '
         'DvUserControl1
@@ -49,10 +51,25 @@ Partial Class FrmDVnewuser
         Me.DvUserControl1.UserID = Nothing
         Me.DvUserControl1.UserName = Nothing
         '
+        'btnSave
+        '
+        resources.ApplyResources(Me.btnSave, "btnSave")
+        Me.btnSave.Name = "btnSave"
+        '
+        'btnCancel
+        '
+        Me.btnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        resources.ApplyResources(Me.btnCancel, "btnCancel")
+        Me.btnCancel.Name = "btnCancel"
+        '
         'FrmDVnewuser
         '
+        Me.AcceptButton = Me.btnSave
+        Me.CancelButton = Me.btnCancel
         resources.ApplyResources(Me, "$this")
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
+        Me.Controls.Add(Me.btnCancel)
+        Me.Controls.Add(Me.btnSave)
         Me.Controls.Add(Me.DvUserControl1)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.MaximizeBox = False
@@ -63,4 +80,6 @@ Partial Class FrmDVnewuser
     End Sub
 
     Friend WithEvents DvUserControl1 As DVUser.DVUserControl
+    Friend WithEvents btnSave As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnCancel As DevExpress.XtraEditors.SimpleButton
 End Class

@@ -23,11 +23,11 @@ Public Class FrmDVnewuser
         DvUserControl1.ControlUseAt = UseAt.Server
     End Sub
 
-    Private Sub btnSave_Click(sender As Object, e As EventArgs)
+    Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
         DvUserControl1.PerformSaveClose(1)
     End Sub
 
-    Private Sub btnCancel_Click(sender As Object, e As EventArgs)
+    Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
         DvUserControl1.PerformSaveClose(0)
     End Sub
 End Class

@@ -695,6 +695,198 @@ Partial Public Class frmServer
         End Try
     End Sub
 
+#Region "Users, groups and external users"
+    ''' <summary>
+    ''' Opens the user dialog, new (USERID "") or for the user given; openFor 1 makes a concurrent user. The
+    ''' licence's limits (the trial's 10 named and 5 read-only users) go to the dialog, which refuses a user
+    ''' past them. The lists are filled again after a save.
+    ''' </summary>
+    Private Sub OpenUser(ByVal uid As String, ByVal openFor As Integer)
+        Try
+            Using frm As New FrmDVnewuser(If(uid = "", 1S, 2S), uid, openFor)
+                frm.DvUserControl1.NamedUser = strNoOfUsers
+                frm.DvUserControl1.ReadonllyUser = strNoOfUsers_ReadOnly
+                frm.DvUserControl1.blnTrail = blnTrail
+                If frm.ShowDialog(Me) = DialogResult.OK Then
+                    If openFor = 1 Then FillConcurrentUsers() Else FillUsers()
+                End If
+            End Using
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub OpenADUser(ByVal openFor As Integer)
+        Try
+            Using frm As New FrmADUser(openFor)
+                frm.AdUserControl1.NamedUser = strNoOfUsers
+                frm.AdUserControl1.ReadonllyUser = strNoOfUsers_ReadOnly
+                frm.AdUserControl1.blnTrail = blnTrail
+                If frm.ShowDialog(Me) = DialogResult.OK Then
+                    If openFor = 1 Then FillConcurrentUsers() Else FillUsers()
+                End If
+            End Using
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>Takes the user off the lists (DELFLAG '0') and out of its groups; the administrator stays.</summary>
+    Private Sub DeleteUser(ByVal gv As DevExpress.XtraGrid.Views.Grid.GridView, ByVal openFor As Integer)
+        Try
+            If gv.FocusedRowHandle < 0 Then Exit Sub
+            Dim uid As String = CStr(gv.GetFocusedRowCellValue("USERID"))
+            If uid = "UR0001" Then
+                XtraMessageBox.Show(Message("GU3"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Exit Sub
+            End If
+            If XtraMessageBox.Show(Message("GU1"), strDVTitleServer, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
+            objDB.cmdExecuteNonQuery("UPDATE USERMASTER SET DELFLAG='0' WHERE USERID=@UID", New ArrayList From {"UID"}, New ArrayList From {uid})
+            objDB.cmdExecuteNonQuery("DELETE FROM USERGROUP WHERE USERID=@UID", New ArrayList From {"UID"}, New ArrayList From {uid})
+            If openFor = 1 Then FillConcurrentUsers() Else FillUsers()
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub cmdAddUser_Click(sender As Object, e As EventArgs) Handles cmdAddUser.Click
+        OpenUser("", 0)
+    End Sub
+
+    Private Sub cmdEditUser_Click(sender As Object, e As EventArgs) Handles cmdEditUser.Click, gdUsers.DoubleClick
+        If gvUsers.FocusedRowHandle >= 0 Then OpenUser(CStr(gvUsers.GetFocusedRowCellValue("USERID")), 0)
+    End Sub
+
+    Private Sub cmdDeleteUser_Click(sender As Object, e As EventArgs) Handles cmdDeleteUser.Click
+        DeleteUser(gvUsers, 0)
+    End Sub
+
+    Private Sub gdUsers_Click(sender As Object, e As EventArgs) Handles gdUsers.Click
+        cmdEditUser.Enabled = gvUsers.FocusedRowHandle >= 0
+        cmdDeleteUser.Enabled = gvUsers.FocusedRowHandle >= 0
+    End Sub
+
+    ''' <summary>Users who may not sign in (ACTIVE off) are drawn grey.</summary>
+    Private Sub gvUsers_CustomDrawCell(sender As Object, e As DevExpress.XtraGrid.Views.Base.RowCellCustomDrawEventArgs) Handles gvUsers.CustomDrawCell, gvConcUser.CustomDrawCell
+        Dim active As Object = CType(sender, DevExpress.XtraGrid.Views.Grid.GridView).GetRowCellValue(e.RowHandle, "ACTIVE")
+        If active IsNot Nothing AndAlso Not IsDBNull(active) AndAlso Not CBool(active) Then e.Appearance.ForeColor = Color.Gray
+    End Sub
+
+    ''' <summary>The audit trail's user list is read again when it opens, so that new users are in it.</summary>
+    Private Sub chkUser_Popup(sender As Object, e As EventArgs) Handles chkUser.Popup
+        If chkUser.Properties.DataSource Is Nothing Then filluser()
+    End Sub
+
+    Private Sub cmdAddADUsers_Click(sender As Object, e As EventArgs) Handles cmdAddADUsers.Click
+        OpenADUser(0)
+    End Sub
+
+    Private Sub tcUsers_SelectedPageChanged(sender As Object, e As DevExpress.XtraTab.TabPageChangedEventArgs) Handles tcUsers.SelectedPageChanged
+        FillUsers()
+    End Sub
+
+    Private Sub OpenGroup(ByVal gid As String)
+        Try
+            Using frm As New FrmGroups(If(gid = "", 1S, 2S), gid)
+                If frm.ShowDialog(Me) = DialogResult.OK Then FillGroups()
+            End Using
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub cmdAddGroup_Click(sender As Object, e As EventArgs) Handles cmdAddGroup.Click
+        OpenGroup("")
+    End Sub
+
+    Private Sub cmdEditGroup_Click(sender As Object, e As EventArgs) Handles cmdEditGroup.Click, gdGroup.DoubleClick
+        If gvGroup.FocusedRowHandle >= 0 Then OpenGroup(CStr(gvGroup.GetFocusedRowCellValue("GROUPID")))
+    End Sub
+
+    ''' <summary>Deletes the group and its memberships; the administrators' group GR0001 stays.</summary>
+    Private Sub cmdDeleteGroup_Click(sender As Object, e As EventArgs) Handles cmdDeleteGroup.Click
+        Try
+            If gvGroup.FocusedRowHandle < 0 Then Exit Sub
+            Dim gid As String = CStr(gvGroup.GetFocusedRowCellValue("GROUPID"))
+            If gid = "GR0001" Then
+                XtraMessageBox.Show(Message("GU4"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Exit Sub
+            End If
+            If XtraMessageBox.Show(Message("GU2"), strDVTitleServer, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
+            objDB.cmdExecuteNonQuery("DELETE FROM USERGROUP WHERE GROUPID=@GID", New ArrayList From {"GID"}, New ArrayList From {gid})
+            objDB.cmdExecuteNonQuery("DELETE FROM GROUPMASTER WHERE GROUPID=@GID", New ArrayList From {"GID"}, New ArrayList From {gid})
+            FillGroups()
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>A new external user is refused past the licence's external users (5 in the trial).</summary>
+    Private Sub btnNewExtUser_Click(sender As Object, e As EventArgs) Handles btnNewExtUser.Click
+        Try
+            If CInt(objDB.cmdExecuteScalar("SELECT COUNT(*) FROM EXTERNALUSER WHERE DELFLAG='1'", False)) >= strNoOfUsers_External Then
+                XtraMessageBox.Show(Message("GU18"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Exit Sub
+            End If
+            Using frm As New FrmExternalUser(1, strUserId)
+                If frm.ShowDialog(Me) = DialogResult.OK Then FillExternalUsers()
+            End Using
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub btnExditExtUser_Click(sender As Object, e As EventArgs) Handles btnExditExtUser.Click, gdExtUser.DoubleClick
+        Try
+            If gvExtUser.FocusedRowHandle < 0 Then Exit Sub
+            Using frm As New FrmExternalUser(2, strUserId, CStr(gvExtUser.GetFocusedRowCellValue("USERID")))
+                If frm.ShowDialog(Me) = DialogResult.OK Then FillExternalUsers()
+            End Using
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub btnDelExtUser_Click(sender As Object, e As EventArgs) Handles btnDelExtUser.Click
+        Try
+            If gvExtUser.FocusedRowHandle < 0 Then Exit Sub
+            If XtraMessageBox.Show(Message("EU2"), strDVTitleServer, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
+            objDB.cmdExecuteNonQuery("UPDATE EXTERNALUSER SET DELFLAG='0' WHERE USERID=@UID", New ArrayList From {"UID"}, New ArrayList From {CStr(gvExtUser.GetFocusedRowCellValue("USERID"))})
+            FillExternalUsers()
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub btnConcNew_Click(sender As Object, e As EventArgs) Handles btnConcNew.Click
+        OpenUser("", 1)
+    End Sub
+
+    Private Sub btnConcEdit_Click(sender As Object, e As EventArgs) Handles btnConcEdit.Click, gdConcUser.DoubleClick
+        If gvConcUser.FocusedRowHandle >= 0 Then OpenUser(CStr(gvConcUser.GetFocusedRowCellValue("USERID")), 1)
+    End Sub
+
+    Private Sub btnConcDelete_Click(sender As Object, e As EventArgs) Handles btnConcDelete.Click
+        DeleteUser(gvConcUser, 1)
+    End Sub
+
+    Private Sub btnConcActAdd_Click(sender As Object, e As EventArgs) Handles btnConcActAdd.Click
+        OpenADUser(1)
+    End Sub
+
+    Private Sub tpConcAllUser_SelectedPageChanged(sender As Object, e As DevExpress.XtraTab.TabPageChangedEventArgs) Handles tpConcAllUser.SelectedPageChanged
+        FillConcurrentUsers()
+    End Sub
+#End Region
+
     ''' <summary>
     ''' The watch folders (advanced = False) or the advanced imports (True): WATCHFOLDER rows set up
     ''' on this server (LOCAL_GLOBALWATCHFOLDER 1), told apart by ADVANCEDIMPORT.

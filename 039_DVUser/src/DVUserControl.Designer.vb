@@ -133,11 +133,13 @@ Partial Class DVUserControl
         Me.cmdSave.Size = New System.Drawing.Size(75, 23)
         Me.cmdSave.TabIndex = 9
         Me.cmdSave.Text = "&Save"
+        Me.cmdSave.Visible = False
         Me.cmdCancel.Location = New System.Drawing.Point(366, 372)
         Me.cmdCancel.Name = "cmdCancel"
         Me.cmdCancel.Size = New System.Drawing.Size(75, 23)
         Me.cmdCancel.TabIndex = 10
         Me.cmdCancel.Text = "&Cancel"
+        Me.cmdCancel.Visible = False
         '
         'DVUserControl
         '

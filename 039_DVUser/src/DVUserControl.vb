@@ -63,13 +63,13 @@ Public Class DVUserControl
     End Sub
 
     ''' <summary>
-    ''' 0 cancels and 1 saves, as the host's buttons ask.
+    ''' 0 cancels and 1 saves, as the host's buttons ask (the host's buttons stand in place of cmdSave and cmdCancel).
     ''' </summary>
     Public Sub PerformSaveClose(ByVal i As Integer)
         If i = SaveClose.Close Then
-            cmdCancel.PerformClick()
+            cmdCancel_Click(Me, EventArgs.Empty)
         ElseIf i = SaveClose.Save Then
-            cmdSave.PerformClick()
+            cmdSave_Click(Me, EventArgs.Empty)
         End If
     End Sub
 

@@ -1,0 +1,170 @@
+Imports System.Reflection
+Imports DevExpress.XtraEditors
+Imports DevExpress.XtraGrid.Views.Grid
+Imports Server_Application
+
+' The Server Manager's editor dialogs as its tabs open them: users and groups, profiles and indexes, watch
+' folders and advanced imports, e-mail capture.
+<Collection("db")>
+Public Class EditorsUsersProfilesTests
+    Private Shared ReadOnly MainModule As Type = GetType(frmServer).Assembly.GetType("Server_Application.MainModule")
+
+    Public Sub New(fx As SqlServerFixture)
+        M("connectionString") = SqlServerFixture.ConnectionString
+        M("objDB") = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
+        M("strUserId") = "UR0001"
+        ' The administrator as setup leaves it.
+        If CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM USERMASTER WHERE USERID='UR0001'")) = 0 Then
+            SqlServerFixture.Scalar("INSERT INTO USERMASTER (USERID,USERNAME,DELFLAG,ACTIVE,AUTHENTICATION,USERTYPE,READONLYUSER,PASSWARD) VALUES ('UR0001','ADMIN','1',1,0,0,0,'')")
+        End If
+        If CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM GROUPMASTER WHERE GROUPID='GR0001'")) = 0 Then
+            SqlServerFixture.Scalar("INSERT INTO GROUPMASTER (GROUPID,GROUPNAME) VALUES ('GR0001','Administrators')")
+        End If
+        ' The main window reads the settings that setup leaves.
+        fx.SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\DVSB\Server", "SQLInstanceName", "127.0.0.1," & SqlServerFixture.Port)
+        fx.SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\DVSB\Server", "DocsLocation", Path.GetTempPath())
+    End Sub
+
+    Private Shared Function Res(ByVal name As String) As String
+        Return New Resources.ResourceManager("Server_Application.Resources", GetType(frmServer).Assembly).GetString(name)
+    End Function
+
+    Private Shared Property M(ByVal name As String) As Object
+        Get
+            Return MainModule.GetField(name).GetValue(Nothing)
+        End Get
+        Set(value As Object)
+            MainModule.GetField(name).SetValue(Nothing, Convert.ChangeType(value, MainModule.GetField(name).FieldType))
+        End Set
+    End Property
+
+    ' The main window on the tab of a tree node (its caption's resource name).
+    Private Shared Function Open(ByVal node As String) As frmServer
+        Dim f As New frmServer
+        f.Show()
+        Dim tree As DevExpress.XtraTreeList.TreeList = Boxes.Find(Of DevExpress.XtraTreeList.TreeList)(f, "trvleft")
+        tree.SetFocusedNode(tree.GetNodeList().First(Function(n) CStr(n.GetValue(0)) = Res(node)))
+        Return f
+    End Function
+
+    Private Shared Sub Page(ByVal f As Form, ByVal tabs As String, ByVal page As String)
+        Boxes.Find(Of DevExpress.XtraTab.XtraTabControl)(f, tabs).SelectedTabPage = Boxes.Find(Of DevExpress.XtraTab.XtraTabPage)(f, page)
+    End Sub
+
+    Private Shared Function View(ByVal f As Form, ByVal grid As String) As GridView
+        Return CType(Boxes.Find(Of DevExpress.XtraGrid.GridControl)(f, grid).MainView, GridView)
+    End Function
+
+    Private Shared Function Rows(ByVal gv As GridView, ByVal col As String) As List(Of String)
+        Return Enumerable.Range(0, gv.RowCount).Select(Function(i) CStr(gv.GetRowCellValue(i, col))).ToList
+    End Function
+
+    Private Shared Sub Focus(ByVal gv As GridView, ByVal col As String, ByVal value As String)
+        gv.FocusedRowHandle = Rows(gv, col).IndexOf(value)
+    End Sub
+
+    ' Clicks a button of the window; dialogs it opens are handled by b, and message boxes answered with answer.
+    Private Shared Sub Click(ByVal f As Form, ByVal button As String, ByVal b As Boxes)
+        Boxes.Find(Of SimpleButton)(f, button).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Sub Fill(ByVal c As Control, ByVal ParamArray pairs As String())
+        For i As Integer = 0 To pairs.Length - 1 Step 2
+            Boxes.Find(Of TextEdit)(c, pairs(i)).Text = pairs(i + 1)
+        Next
+    End Sub
+
+    Private Shared Function UserDialog(ByVal name As String, ByVal fullName As String) As Action(Of FrmDVnewuser)
+        Return Sub(d)
+                   Fill(d, "txtUser", name, "txtFullName", fullName, "txtEmail", "someone@example.org")
+                   If Boxes.Find(Of TextEdit)(d, "txtPwd").Enabled Then Fill(d, "txtPwd", "Secret#2026x", "txtConPwd", "Secret#2026x")
+                   Boxes.Find(Of SimpleButton)(d, "btnSave").PerformClick()
+                   If d.Visible Then d.Close()
+               End Sub
+    End Function
+
+    ' A new user's password goes through the placeholder key, so users are added here as the directory
+    ' dialog adds them (no password), then edited in the user dialog and deleted.
+    <Fact>
+    Public Sub UsersAndGroupsAreAddedEditedAndDeleted()
+        M("strNoOfUsers") = 100 : M("strNoOfUsers_ReadOnly") = 100
+        Dim name As String = "u" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim f As frmServer = Open("frmServer_trvLeft_Node4")
+        Using b As New Boxes(DialogResult.Yes)
+            b.On(Of FrmADUser)(Sub(d)
+                                   Fill(d, "txtUser", name, "txtFullName", "First Name", "txtEmail", "first@example.org")
+                                   Boxes.Find(Of SimpleButton)(d, "BtnSave").PerformClick()
+                                   If d.Visible Then d.Close()
+                               End Sub)
+            Page(f, "tcUsers", "tpADUsers")
+            Click(f, "cmdAddADUsers", b)
+            Page(f, "tcUsers", "tpAllUsers")
+            Dim gv As GridView = View(f, "gdUsers")
+            Assert.Contains(name, Rows(gv, "USERNAME"))
+            Assert.Contains(name, Rows(View(f, "gdADUsers"), "USERNAME"))
+            Dim uid As String = CStr(SqlServerFixture.Scalar("SELECT USERID FROM USERMASTER WHERE USERNAME=@p0 AND DELFLAG='1'", name))
+            Focus(gv, "USERNAME", name)
+            b.On(Of FrmDVnewuser)(UserDialog(name, "Second Name"))
+            Click(f, "cmdEditUser", b)
+            Assert.Equal("Second Name", SqlServerFixture.Scalar("SELECT FULLNAME FROM USERMASTER WHERE USERID=@p0", uid))
+            Focus(gv, "USERNAME", name)
+            Click(f, "cmdDeleteUser", b)
+            Assert.Equal("0", SqlServerFixture.Scalar("SELECT DELFLAG FROM USERMASTER WHERE USERID=@p0", uid))
+            Assert.DoesNotContain(name, Rows(gv, "USERNAME"))
+            Assert.Empty(b.Texts.Where(Function(t) t <> Message("GU1")))
+        End Using
+        f.Dispose()
+
+        Dim group As String = "g" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        f = Open("frmServer_trvLeft_Node5")
+        Using b As New Boxes(DialogResult.Yes)
+            b.On(Of FrmGroups)(Sub(d)
+                                   Fill(d, "txtName", group)
+                                   Boxes.Find(Of SimpleButton)(d, "BtnSave").PerformClick()
+                                   If d.Visible Then d.Close()
+                               End Sub)
+            Click(f, "cmdAddGroup", b)
+            Dim gv As GridView = View(f, "gdGroup")
+            Assert.Contains(group, Rows(gv, "GROUPNAME"))
+            Focus(gv, "GROUPNAME", group)
+            Click(f, "cmdDeleteGroup", b)
+            Assert.Equal(0, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM GROUPMASTER WHERE GROUPNAME=@p0", group)))
+            Assert.DoesNotContain(group, Rows(gv, "GROUPNAME"))
+        End Using
+        f.Dispose()
+    End Sub
+
+    Private Shared Function Message(ByVal tag As String) As String
+        Return CStr(MainModule.GetMethod("Message").Invoke(Nothing, {tag}))
+    End Function
+
+    <Fact>
+    Public Sub UserDialogsRefuseEmptyNamesDuplicatesAndUsersPastTheTrialLimits()
+        M("strNoOfUsers") = 100 : M("strNoOfUsers_ReadOnly") = 100
+        Dim f As frmServer = Open("frmServer_trvLeft_Node4")
+        Dim taken As String = "t" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        SqlServerFixture.Scalar("INSERT INTO USERMASTER (USERID,USERNAME,DELFLAG,ACTIVE,AUTHENTICATION,USERTYPE,READONLYUSER) VALUES (@p0,@p1,'1',1,0,0,0)", "UT" & taken.Substring(1, 4), taken)
+        Using b As New Boxes(DialogResult.OK)
+            b.On(Of FrmDVnewuser)(UserDialog("", "Nobody"))
+            Click(f, "cmdAddUser", b)
+            b.On(Of FrmDVnewuser)(UserDialog(taken.ToUpper, "Twin"))
+            Click(f, "cmdAddUser", b)
+            ' The trial's named users: with the live ones at the limit a new one is refused.
+            M("strNoOfUsers") = CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM USERMASTER WHERE DELFLAG='1' AND USERTYPE=0 AND READONLYUSER=0"))
+            b.On(Of FrmDVnewuser)(UserDialog("over", "Over"))
+            Click(f, "cmdAddUser", b)
+            Assert.Equal({DVUser.DVUserModule.Message("GU11"), DVUser.DVUserModule.Message("GU6"), DVUser.DVUserModule.Message("GU18")}, b.Texts)
+        End Using
+        f.Dispose()
+        ' The trial's five external users.
+        M("strNoOfUsers_External") = CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM EXTERNALUSER WHERE DELFLAG='1'"))
+        f = Open("frmServer_trvLeft_Node34")
+        Using b As New Boxes(DialogResult.OK)
+            b.On(Of FrmExternalUser)(Sub(d) d.Close())
+            Click(f, "btnNewExtUser", b)
+            Assert.Equal({Message("GU18")}, b.Texts)
+        End Using
+        f.Dispose()
+    End Sub
+End Class
