@@ -141,10 +141,10 @@ CREATE TABLE PROFILEPROPERTIES (
 )
 GO
 CREATE TABLE PROPERTYVALUE (
+    -- 055, 056: the value's number (AddStaticValue); 014's frmAddProperties reads the columns by position
+    PID INT NULL,
     PROPERTYID VARCHAR(6) NOT NULL,
-    PROPERTYVALUE NVARCHAR(500) NULL,
-    -- 055, 056: the value's number (AddStaticValue)
-    PID INT NULL
+    PROPERTYVALUE NVARCHAR(500) NULL
 )
 GO
 CREATE TABLE FILEPROPERTIES (

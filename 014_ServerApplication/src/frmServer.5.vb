@@ -440,6 +440,105 @@ Partial Public Class frmServer
         End Try
     End Function
 
+#Region "Profiles and indexes"
+    Private Sub OpenProfile(ByVal profId As String)
+        Try
+            Using frm As New frmAddProfile(If(profId = "", 0S, 1S), If(profId = "", "PF0000", profId))
+                If frm.ShowDialog(Me) = DialogResult.OK Then FillProfile()
+            End Using
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub OpenProperty(ByVal propId As String)
+        Try
+            Using frm As New frmAddProperties(If(propId = "", 0S, 1S), If(propId = "", "PR0000", propId))
+                If frm.ShowDialog(Me) = DialogResult.OK Then FillProperties()
+            End Using
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub cmdAddProf_Click(sender As Object, e As EventArgs) Handles cmdAddProf.Click
+        OpenProfile("")
+    End Sub
+
+    Private Sub cmdEditProf_Click(sender As Object, e As EventArgs) Handles cmdEditProf.Click, gdProfile.DoubleClick
+        If gvProfile.FocusedRowHandle >= 0 Then OpenProfile(CStr(gvProfile.GetFocusedRowCellValue("PROFILEID")))
+    End Sub
+
+    ''' <summary>
+    ''' Deletes the profile with its index list, index rules and file-name mapping; a profile that folders
+    ''' use stays.
+    ''' </summary>
+    Private Sub cmdDeleteProf_Click(sender As Object, e As EventArgs) Handles cmdDeleteProf.Click
+        Try
+            If gvProfile.FocusedRowHandle < 0 Then Exit Sub
+            Dim id As New ArrayList From {CStr(gvProfile.GetFocusedRowCellValue("PROFILEID"))}
+            If CInt(objDB.cmdExecuteScalar("SELECT COUNT(*) FROM FOLDERSTRUCTURE WHERE PROFID='" & Replace(id(0), "'", "''") & "'", False)) > 0 Then
+                XtraMessageBox.Show(Message("PP3"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Exit Sub
+            End If
+            If XtraMessageBox.Show(Message("PP1"), strDVTitleServer, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
+            For Each t As String In {"PROFILEPROPERTIES", "PROFILEPROPMAPPING", "EXT_PROFILE_DETAIL", "PROFILE"}
+                objDB.cmdExecuteNonQuery("DELETE FROM " & t & " WHERE PROFILEID=@ID", New ArrayList From {"ID"}, id)
+            Next
+            FillProfile()
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub cmdAddProp_Click(sender As Object, e As EventArgs) Handles cmdAddProp.Click
+        OpenProperty("")
+    End Sub
+
+    Private Sub cmdEditProp_Click(sender As Object, e As EventArgs) Handles cmdEditProp.Click, gdProperty.DoubleClick
+        If gvProperty.FocusedRowHandle >= 0 Then OpenProperty(CStr(gvProperty.GetFocusedRowCellValue("PROPERTYID")))
+    End Sub
+
+    ''' <summary>Deletes an index with its values; one that a profile lists stays.</summary>
+    Private Sub cmdDelProp_Click(sender As Object, e As EventArgs) Handles cmdDelProp.Click
+        Try
+            If gvProperty.FocusedRowHandle < 0 Then Exit Sub
+            Dim id As New ArrayList From {CStr(gvProperty.GetFocusedRowCellValue("PROPERTYID"))}
+            If CInt(objDB.cmdExecuteScalar("SELECT COUNT(*) FROM PROFILEPROPERTIES WHERE PROPERTYID='" & Replace(id(0), "'", "''") & "'", False)) > 0 Then
+                XtraMessageBox.Show(Message("PP4"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Exit Sub
+            End If
+            If XtraMessageBox.Show(Message("PP2"), strDVTitleServer, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
+            For Each t As String In {"PROPERTYVALUE", "EXTERNAL_PROPERTIES", "PROPERTIES"}
+                objDB.cmdExecuteNonQuery("DELETE FROM " & t & " WHERE PROPERTYID=@ID", New ArrayList From {"ID"}, id)
+            Next
+            FillProperties()
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>A click on a row focuses it, so that Edit and Delete act on the row under the pointer.</summary>
+    Private Sub gdProfile_MouseUp(sender As Object, e As MouseEventArgs) Handles gdProfile.MouseUp, gdProperty.MouseUp
+        Dim gv As DevExpress.XtraGrid.Views.Grid.GridView = If(sender Is gdProfile, gvProfile, gvProperty)
+        Dim hi As DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitInfo = gv.CalcHitInfo(e.Location)
+        If hi.InRow Then gv.FocusedRowHandle = hi.RowHandle
+    End Sub
+
+    ''' <summary>Each page of the tab is read again as it opens.</summary>
+    Private Sub tcProfileProperty_SelectedPageChanging(sender As Object, e As DevExpress.XtraTab.TabPageChangingEventArgs) Handles tcProfileProperty.SelectedPageChanging
+        If e.Page Is XtraTabPage1 Then
+            FillProfile()
+        ElseIf e.Page Is XtraTabPage3 Then
+            FillProperties()
+        End If
+    End Sub
+#End Region
+
     ''' <summary>
     ''' Creates controllers for the file server, OCR, jobs and alerts services by their service
     ''' names.

@@ -9,7 +9,14 @@ Imports Server_Application
 Public Class EditorsUsersProfilesTests
     Private Shared ReadOnly MainModule As Type = GetType(frmServer).Assembly.GetType("Server_Application.MainModule")
 
+    Private ReadOnly fx As SqlServerFixture
+
+    Private Sub fxSet(ByVal name As String, ByVal value As String)
+        fx.SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\DVSB\Server", name, value)
+    End Sub
+
     Public Sub New(fx As SqlServerFixture)
+        Me.fx = fx
         M("connectionString") = SqlServerFixture.ConnectionString
         M("objDB") = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
         M("strUserId") = "UR0001"
@@ -138,6 +145,77 @@ Public Class EditorsUsersProfilesTests
     Private Shared Function Message(ByVal tag As String) As String
         Return CStr(MainModule.GetMethod("Message").Invoke(Nothing, {tag}))
     End Function
+
+    Private Shared Function Save(Of T As Form)(ByVal button As String, ByVal fill As Action(Of T)) As Action(Of T)
+        Return Sub(d)
+                   fill(d)
+                   Boxes.Find(Of SimpleButton)(d, button).PerformClick()
+                   If d.Visible Then d.Close()
+               End Sub
+    End Function
+
+    ' An index and a profile that lists it, each added, edited and deleted from the Profiles tab.
+    <Fact>
+    Public Sub ProfilesAndIndexesAreAddedEditedAndDeleted()
+        Dim index As String = "i" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim profile As String = "p" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        fxSet("LNCULTURE", "en-US")
+        Dim f As frmServer = Open("frmServer_trvLeft_Node7")
+        Using b As New Boxes(DialogResult.Yes)
+            Page(f, "tcProfileProperty", "XtraTabPage3")
+            b.On(Of frmAddProperties)(Save(Of frmAddProperties)("cmdSave", Sub(d) Fill(d, "txtProperty", index, "txtDesc", "first")))
+            Click(f, "cmdAddProp", b)
+            Dim gvProp As GridView = View(f, "gdProperty")
+            Assert.Contains(index, Rows(gvProp, "PROPERTYNAME"))
+            Dim pid As String = CStr(SqlServerFixture.Scalar("SELECT PROPERTYID FROM PROPERTIES WHERE PROPERTYNAME=@p0", index))
+            Assert.Equal("Text", SqlServerFixture.Scalar("SELECT DATATYPE FROM PROPERTIES WHERE PROPERTYID=@p0", pid))
+            Focus(gvProp, "PROPERTYNAME", index)
+            b.On(Of frmAddProperties)(Save(Of frmAddProperties)("cmdSave", Sub(d)
+                                                                               Assert.Equal(index, Boxes.Find(Of TextEdit)(d, "txtProperty").Text)
+                                                                               Fill(d, "txtDesc", "second")
+                                                                           End Sub))
+            Click(f, "cmdEditProp", b)
+            Assert.Equal("second", SqlServerFixture.Scalar("SELECT PROPERTYDESC FROM PROPERTIES WHERE PROPERTYID=@p0", pid))
+
+            Page(f, "tcProfileProperty", "XtraTabPage1")
+            b.On(Of frmAddProfile)(Save(Of frmAddProfile)("cmdSave", Sub(d)
+                                                                         Fill(d, "txtProfile", profile)
+                                                                         Dim avail As GridView = View(d, "gdAvailProp")
+                                                                         avail.ClearSelection()
+                                                                         avail.SelectRow(Rows(avail, "PROPERTYID").IndexOf(pid))
+                                                                         Boxes.Find(Of SimpleButton)(d, "cmdAdd").PerformClick()
+                                                                     End Sub))
+            Click(f, "cmdAddProf", b)
+            Dim gvProf As GridView = View(f, "gdProfile")
+            Assert.Contains(profile, Rows(gvProf, "PROFILENAME"))
+            Dim prof As String = CStr(SqlServerFixture.Scalar("SELECT PROFILEID FROM PROFILE WHERE PROFILENAME=@p0", profile))
+            Assert.Equal(pid, SqlServerFixture.Scalar("SELECT PROPERTYID FROM PROFILEPROPERTIES WHERE PROFILEID=@p0", prof))
+            Focus(gvProf, "PROFILENAME", profile)
+            b.On(Of frmAddProfile)(Save(Of frmAddProfile)("cmdSave", Sub(d)
+                                                                         Assert.Equal(1, View(d, "gdAssgProp").RowCount)
+                                                                         Fill(d, "txtDescr", "edited")
+                                                                     End Sub))
+            Click(f, "cmdEditProf", b)
+            Assert.Equal("edited", SqlServerFixture.Scalar("SELECT PROFILEDESC FROM PROFILE WHERE PROFILEID=@p0", prof))
+            Assert.Equal(1, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM PROFILEPROPERTIES WHERE PROFILEID=@p0", prof)))
+
+            ' The index stays while the profile lists it; then the profile goes, and the index.
+            Page(f, "tcProfileProperty", "XtraTabPage3")
+            Focus(gvProp, "PROPERTYNAME", index)
+            Click(f, "cmdDelProp", b)
+            Page(f, "tcProfileProperty", "XtraTabPage1")
+            Focus(gvProf, "PROFILENAME", profile)
+            Click(f, "cmdDeleteProf", b)
+            Assert.DoesNotContain(profile, Rows(gvProf, "PROFILENAME"))
+            Page(f, "tcProfileProperty", "XtraTabPage3")
+            Focus(gvProp, "PROPERTYNAME", index)
+            Click(f, "cmdDelProp", b)
+            Assert.DoesNotContain(index, Rows(gvProp, "PROPERTYNAME"))
+            Assert.Equal(0, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM PROFILEPROPERTIES WHERE PROFILEID=@p0", prof)))
+            Assert.Equal({Message("PP4"), Message("PP1"), Message("PP2")}, b.Texts)
+        End Using
+        f.Dispose()
+    End Sub
 
     <Fact>
     Public Sub UserDialogsRefuseEmptyNamesDuplicatesAndUsersPastTheTrialLimits()
