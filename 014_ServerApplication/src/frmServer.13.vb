@@ -912,6 +912,98 @@ Partial Public Class frmServer
         End Try
     End Sub
 
+#Region "Watch folders, advanced imports and e-mail capture"
+    ''' <summary>Opens the wizard, new (wfid "") or for the watch folder given; advanced for an advanced import.</summary>
+    Private Sub OpenWatchFolder(ByVal wfid As String, ByVal advanced As Boolean)
+        Try
+            Using frm As frmWatchFolderWizard = If(wfid = "", New frmWatchFolderWizard(advanced), New frmWatchFolderWizard(wfid, advanced))
+                If frm.ShowDialog(Me) = DialogResult.OK Then FillWatchFolders(advanced)
+            End Using
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>Deletes the watch folder with its users, index values and index mapping.</summary>
+    Private Sub DeleteWatchFolder(ByVal gv As DevExpress.XtraGrid.Views.Grid.GridView, ByVal advanced As Boolean)
+        Try
+            If gv.FocusedRowHandle < 0 Then Exit Sub
+            If XtraMessageBox.Show(Message("WF1"), strDVTitleServer, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
+            Dim id As New ArrayList From {CInt(gv.GetFocusedRowCellValue("WFID"))}
+            For Each t As String In {"WATCHFOLDERSECURITY", "WATCHFOLDERPROPERTY", "WATCHFOLDERPROP_MAPPING", "WATCHFOLDER"}
+                objDB.cmdExecuteNonQuery("DELETE FROM " & t & " WHERE WFID=@ID", New ArrayList From {"ID"}, id)
+            Next
+            FillWatchFolders(advanced)
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub cmdNewWatchFolder_Click(sender As Object, e As EventArgs) Handles cmdNewWatchFolder.Click
+        OpenWatchFolder("", False)
+    End Sub
+
+    Private Sub cmdEditWatchFolder_Click(sender As Object, e As EventArgs) Handles cmdEditWatchFolder.Click, gvSWF.DoubleClick
+        If gvSWF.FocusedRowHandle >= 0 Then OpenWatchFolder(CStr(gvSWF.GetFocusedRowCellValue("WFID")), False)
+    End Sub
+
+    Private Sub cmdDelWatchFolder_Click(sender As Object, e As EventArgs) Handles cmdDelWatchFolder.Click
+        DeleteWatchFolder(gvSWF, False)
+    End Sub
+
+    Private Sub btnNewAdvImp_Click(sender As Object, e As EventArgs) Handles btnNewAdvImp.Click
+        OpenWatchFolder("", True)
+    End Sub
+
+    Private Sub btnEditAdvImp_Click(sender As Object, e As EventArgs) Handles btnEditAdvImp.Click, gvAdvancedImport.DoubleClick
+        If gvAdvancedImport.FocusedRowHandle >= 0 Then OpenWatchFolder(CStr(gvAdvancedImport.GetFocusedRowCellValue("WFID")), True)
+    End Sub
+
+    Private Sub btnDelAdvImp_Click(sender As Object, e As EventArgs) Handles btnDelAdvImp.Click
+        DeleteWatchFolder(gvAdvancedImport, True)
+    End Sub
+
+    ''' <summary>The e-mail capture job dialog, new or for the job given; the list is read again when it closes.</summary>
+    Private Sub OpenEmailCapture(ByVal mode As FileOpenMode, ByVal id As Integer)
+        Try
+            Using frm As New frmEmailCapture(mode, id)
+                frm.ShowDialog(Me)
+            End Using
+            FillEmailCapture()
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub btnEmailSave_Click(sender As Object, e As EventArgs) Handles btnEmailSave.Click
+        OpenEmailCapture(FileOpenMode.ADD, 0)
+    End Sub
+
+    Private Sub btnEmailEdit_Click(sender As Object, e As EventArgs) Handles btnEmailEdit.Click, gvEmailCapture.DoubleClick
+        If gvEmailCapture.FocusedRowHandle >= 0 Then OpenEmailCapture(FileOpenMode.EDIT, CInt(gvEmailCapture.GetFocusedRowCellValue("EMAILCAPTUREID")))
+    End Sub
+
+    Private Sub btnEmailDelete_Click(sender As Object, e As EventArgs) Handles btnEmailDelete.Click
+        Try
+            If gvEmailCapture.FocusedRowHandle < 0 Then Exit Sub
+            If XtraMessageBox.Show(Message("EM16"), strDVTitleServer, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
+            objDB.storeProcedureNonQuery("UPDATE_EMAILCAPTURE", New ArrayList From {"INTID", "EMAILCAPTUREID"}, New ArrayList From {3, CInt(gvEmailCapture.GetFocusedRowCellValue("EMAILCAPTUREID"))})
+            FillEmailCapture()
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub gvEmailCapture_MouseUp(sender As Object, e As MouseEventArgs) Handles gvEmailCapture.MouseUp
+        Dim hi As DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitInfo = gvEmailCapture.CalcHitInfo(e.Location)
+        If hi.InRow Then gvEmailCapture.FocusedRowHandle = hi.RowHandle
+    End Sub
+#End Region
+
     Private Sub FillEmailCapture()
         Try
             ShowList(gdEmailCapture, gvEmailCapture, objDB.cmdDataTable("SELECT EMAILCAPTUREID,CAPTURENAME,DESCRIPTION,PROTOCOLTYPE,ISENABLE FROM EMAILCAPTURE ORDER BY CAPTURENAME"),

@@ -217,6 +217,64 @@ Public Class EditorsUsersProfilesTests
         f.Dispose()
     End Sub
 
+    ' Walks the wizard to its end: a watch folder sends to the users picked, an advanced import stores in the
+    ' folder the repository picker gives (its name and id set here as the picker sets them), with no index file.
+    Private Shared Sub Finish(ByVal d As Form)
+        Dim dest As RadioGroup = Boxes.Find(Of RadioGroup)(d, "RbtnDestOpt")
+        If dest.Properties.Items(0).Enabled Then
+            dest.SelectedIndex = 0
+            Boxes.Find(Of SimpleButton)(d, "btnNext").PerformClick()
+            Boxes.Find(Of SimpleButton)(d, "btnFinish").PerformClick()
+        Else
+            Dim location As TextEdit = Boxes.Find(Of TextEdit)(d, "txtLocation")
+            location.Text = "\Imports"
+            location.Tag = "FD00000001"
+            Boxes.Find(Of SimpleButton)(d, "btnNext").PerformClick()
+            Boxes.Find(Of RadioGroup)(d, "rdgCapture_Type").SelectedIndex = 2
+            Boxes.Find(Of SimpleButton)(d, "btnNext3").PerformClick()
+            Boxes.Find(Of SimpleButton)(d, "btnFinish_Adv").PerformClick()
+        End If
+        If d.Visible Then d.Close()
+    End Sub
+
+    ' A watch folder and an advanced import, each added through the wizard, renamed and deleted from their tabs.
+    <Fact>
+    Public Sub WatchFoldersAndAdvancedImportsAreAddedEditedAndDeleted()
+        Dim source As String = Path.Combine(Path.GetTempPath(), "wf-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(source)
+        For Each t As String() In {({"frmServer_trvLeft_Node9", "gdSWF", "cmdNewWatchFolder", "cmdEditWatchFolder", "cmdDelWatchFolder"}),
+                                   ({"frmServer_trvLeft_Node9_1", "gdAdvancedImport", "btnNewAdvImp", "btnEditAdvImp", "btnDelAdvImp"})}
+            Dim name As String = "w" & Guid.NewGuid.ToString("N").Substring(0, 8)
+            Dim f As frmServer = Open(t(0))
+            ' The wizard's class is the part's own (Friend): any modal dialog is taken for it.
+            Dim wizard As Action(Of Form) = Nothing
+            Using b As New Boxes(Sub(d) wizard(d), DialogResult.Yes)
+                wizard = (Sub(d)
+                              Fill(d, "txtName", name, "txtwatchfolderpath", source)
+                              Finish(d)
+                          End Sub)
+                Click(f, t(2), b)
+                Dim gv As GridView = View(f, t(1))
+                Assert.True(Rows(gv, "FOLDERNAME").Contains(name), String.Join("|", b.Texts))
+                Dim wfid As Integer = CInt(SqlServerFixture.Scalar("SELECT WFID FROM WATCHFOLDER WHERE FOLDERNAME=@p0", name))
+                Assert.Equal(source, SqlServerFixture.Scalar("SELECT FOLDERPATH FROM WATCHFOLDER WHERE WFID=@p0", wfid))
+                Focus(gv, "FOLDERNAME", name)
+                wizard = (Sub(d)
+                              Assert.Equal(name, Boxes.Find(Of TextEdit)(d, "txtName").Text)
+                              Fill(d, "txtName", name & "x")
+                              Finish(d)
+                          End Sub)
+                Click(f, t(3), b)
+                Assert.Equal(name & "x", SqlServerFixture.Scalar("SELECT FOLDERNAME FROM WATCHFOLDER WHERE WFID=@p0", wfid))
+                Focus(gv, "FOLDERNAME", name & "x")
+                Click(f, t(4), b)
+                Assert.Equal(0, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM WATCHFOLDER WHERE WFID=@p0", wfid)))
+                Assert.Equal(0, gv.RowCount)
+            End Using
+            f.Dispose()
+        Next
+    End Sub
+
     <Fact>
     Public Sub UserDialogsRefuseEmptyNamesDuplicatesAndUsersPastTheTrialLimits()
         M("strNoOfUsers") = 100 : M("strNoOfUsers_ReadOnly") = 100
