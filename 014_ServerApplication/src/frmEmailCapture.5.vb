@@ -614,4 +614,66 @@ Partial Public Class frmEmailCapture
             End If
         End Try
     End Sub
+
+    Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
+        Close()
+    End Sub
+
+    ''' <summary>The port a classic POP or IMAP connection uses by default, with the labels for that protocol.</summary>
+    Private Sub cmbProtocol_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbProtocol.SelectedIndexChanged
+        Dim pop As Boolean = cmbProtocol.Text = "POP"
+        If lkpMailServer.EditValue = 1 Then txtPort.Text = If(pop, portnumberClassicpop, portnumberClassicimap)
+        lblPortNumber.Visible = Not pop
+        lblForPop.Visible = pop
+        lblExample.Visible = Not pop
+        lblPopServerName.Visible = pop
+    End Sub
+
+    ''' <summary>
+    ''' Classic (1) signs in with the password and is verified; OAuth2 hides the password and connects
+    ''' instead, on the OAuth2 port.
+    ''' </summary>
+    Private Sub lkpMailServer_EditValueChanged(sender As Object, e As EventArgs) Handles lkpMailServer.EditValueChanged
+        If lkpMailServer.EditValue = 1 Then
+            txtPassword.Visible = True
+            btnVerify.Tag = "VERIFY"
+            btnVerify.Text = My.Resources.btnVerify_caption1
+            txtPort.Text = If(cmbProtocol.Text = "POP", portnumberClassicpop, portnumberClassicimap)
+        Else
+            txtPassword.Visible = False
+            btnVerify.Tag = If(blnOAuth2Connected, "DISCONNECT", "CONNECT")
+            btnVerify.Text = If(blnOAuth2Connected, My.Resources.btnVerify_caption3, My.Resources.btnVerify_caption2)
+            txtPort.Text = portnumberOauth
+        End If
+    End Sub
+
+    ''' <summary>The mailbox's user is an e-mail address, as Verify requires.</summary>
+    Private Sub txtUserName_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles txtUserName.Validating
+        If txtUserName.Text.Trim <> "" AndAlso Not IsValidEmailAddress(txtUserName.Text.Trim) Then
+            XtraMessageBox.Show(Me, Message("EA18"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End If
+    End Sub
+
+    ''' <summary>Moves the focused rule one place up or down; the rows' order is the rules' priority on saving.</summary>
+    Private Sub cmdUp_Click(sender As Object, e As EventArgs) Handles cmdUp.Click, cmdDown.Click
+        Dim i As Integer = gvRulesList.FocusedRowHandle
+        Dim j As Integer = If(sender Is cmdUp, i - 1, i + 1)
+        If i < 0 OrElse j < 0 OrElse j >= dtRulesList.Rows.Count Then Exit Sub
+        Dim row As Object() = dtRulesList.Rows(i).ItemArray
+        dtRulesList.Rows(i).ItemArray = dtRulesList.Rows(j).ItemArray
+        dtRulesList.Rows(j).ItemArray = row
+        Dim rule As EmailCaptureRulesList = emailCaptureRulesList(i)
+        emailCaptureRulesList(i) = emailCaptureRulesList(j)
+        emailCaptureRulesList(j) = rule
+        gvRulesList.FocusedRowHandle = j
+    End Sub
+
+    Private Sub gdRulesList_DoubleClick(sender As Object, e As EventArgs) Handles gdRulesList.DoubleClick
+        If gvRulesList.FocusedRowHandle >= 0 Then btnEditRule.PerformClick()
+    End Sub
+
+    Private Sub gvRulesList_MouseUp(sender As Object, e As MouseEventArgs) Handles gvRulesList.MouseUp
+        Dim hi As DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitInfo = gvRulesList.CalcHitInfo(e.Location)
+        If hi.InRow Then gvRulesList.FocusedRowHandle = hi.RowHandle
+    End Sub
 End Class

@@ -17,6 +17,8 @@ Public Class EditorsUsersProfilesTests
 
     Public Sub New(fx As SqlServerFixture)
         Me.fx = fx
+        ' Pooled connections opened before another test dropped and made the database again still point at the old one.
+        System.Data.SqlClient.SqlConnection.ClearAllPools()
         M("connectionString") = SqlServerFixture.ConnectionString
         M("objDB") = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
         M("strUserId") = "UR0001"
@@ -273,6 +275,72 @@ Public Class EditorsUsersProfilesTests
             End Using
             f.Dispose()
         Next
+    End Sub
+
+    ' An e-mail capture job with one rule (capture all, the mail filed as PDF in a top folder), added, edited and
+    ' deleted from the E-mail Capture tab. The mailbox is not reached: Next is enabled as a verified mailbox leaves it.
+    <Fact>
+    Public Sub EmailCaptureJobsAreAddedEditedAndDeleted()
+        Dim name As String = "e" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim folder As String = "Mail" & name
+        SqlServerFixture.Scalar("INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME) VALUES (@p0,@p1)", "FD" & name.Substring(1, 8), folder)
+        Dim f As frmServer = Open("frmServer_trvLeft_Node35")
+        Using b As New Boxes(DialogResult.Yes)
+            b.On(Of frmEmailCaptureRules)(Sub(d)
+                                              Fill(d, "txtRuleName", "all mail")
+                                              Boxes.Find(Of CheckEdit)(d, "ckbCaptureAll").Checked = True
+                                              Boxes.Find(Of SimpleButton)(d, "btnNext2").PerformClick()
+                                              Boxes.Find(Of CheckEdit)(d, "cmbPDF").Checked = True
+                                              Boxes.Find(Of Control)(d, "btnEmailPDF").Text = folder & "\"
+                                              Fill(d, "txtFilename", "mail")
+                                              Boxes.Find(Of SimpleButton)(d, "btnNext3").PerformClick()
+                                              Boxes.Find(Of SimpleButton)(d, "btnClose").PerformClick()
+                                              If d.Visible Then d.Close()
+                                          End Sub)
+            b.On(Of frmEmailCapture)(Sub(d)
+                                         Fill(d, "txtEmailName", name, "txtServer", "127.0.0.1", "txtUserName", "capture@example.org")
+                                         Boxes.Find(Of LookUpEdit)(d, "lkpMailServer").EditValue = 2
+                                         ' the mailbox's folders, as Verify lists them
+                                         Dim folders As ComboBoxEdit = Boxes.Find(Of ComboBoxEdit)(d, "cmbFolder")
+                                         folders.Properties.Items.Add("INBOX")
+                                         folders.SelectedIndex = 0
+                                         Boxes.Find(Of SpinEdit)(d, "btnInterval").EditValue = 5
+                                         Boxes.Find(Of SimpleButton)(d, "btnNext1").Enabled = True
+                                         Boxes.Find(Of SimpleButton)(d, "btnNext1").PerformClick()
+                                         Boxes.Find(Of SimpleButton)(d, "btnAddNewRule").PerformClick()
+                                         Boxes.Find(Of SimpleButton)(d, "btnFinalSave").PerformClick()
+                                         If d.Visible Then d.Close()
+                                     End Sub)
+            Click(f, "btnEmailSave", b)
+            Assert.Empty(b.Texts)
+        End Using
+        Dim gv As GridView = View(f, "gdEmailCapture")
+        Assert.Contains(name, Rows(gv, "CAPTURENAME"))
+        Dim id As Integer = CInt(SqlServerFixture.Scalar("SELECT EMAILCAPTUREID FROM EMAILCAPTURE WHERE CAPTURENAME=@p0", name))
+        Assert.Equal("all mail", SqlServerFixture.Scalar("SELECT NAME FROM EMAILCAPTURERULE WHERE EMAILCAPTUREID=@p0", id))
+        Assert.Equal("INBOX", SqlServerFixture.Scalar("SELECT OUTBOXFOLDER FROM EMAILCAPTURE WHERE EMAILCAPTUREID=@p0", id))
+        Using b As New Boxes(DialogResult.Yes)
+            Focus(gv, "CAPTURENAME", name)
+            b.On(Of frmEmailCapture)(Sub(d)
+                                         Assert.Equal(name, Boxes.Find(Of TextEdit)(d, "txtEmailName").Text)
+                                         Assert.Equal(1, View(d, "gdRulesList").RowCount)
+                                         Fill(d, "txtEmailDescription", "edited")
+                                         Boxes.Find(Of SimpleButton)(d, "btnNext1").Enabled = True
+                                         Boxes.Find(Of SimpleButton)(d, "btnNext1").PerformClick()
+                                         Boxes.Find(Of SimpleButton)(d, "btnFinalSave").PerformClick()
+                                         If d.Visible Then d.Close()
+                                     End Sub)
+            Click(f, "btnEmailEdit", b)
+            Assert.Equal("edited", SqlServerFixture.Scalar("SELECT DESCRIPTION FROM EMAILCAPTURE WHERE EMAILCAPTUREID=@p0", id))
+            Assert.Equal("INBOX", SqlServerFixture.Scalar("SELECT OUTBOXFOLDER FROM EMAILCAPTURE WHERE EMAILCAPTUREID=@p0", id))
+            Assert.Equal("all mail", SqlServerFixture.Scalar("SELECT NAME FROM EMAILCAPTURERULE WHERE EMAILCAPTUREID=@p0", id))
+            Focus(gv, "CAPTURENAME", name)
+            Click(f, "btnEmailDelete", b)
+            Assert.DoesNotContain(name, Rows(gv, "CAPTURENAME"))
+            Assert.Equal(0, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM EMAILCAPTURERULE WHERE EMAILCAPTUREID=@p0", id)))
+            Assert.Equal({Message("EM16")}, b.Texts)
+        End Using
+        f.Dispose()
     End Sub
 
     <Fact>

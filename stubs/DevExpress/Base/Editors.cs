@@ -406,7 +406,8 @@ namespace DevExpress.XtraEditors
             get { var l = ItemList; for (int i = 0; i < l.Count; i++) if (ListHelper.Same(ItemValue(i), EditValue)) return i; return -1; }
             set { var l = ItemList; var old = SelectedIndex; ChangeEditValue(value >= 0 && value < l.Count ? ItemValue(value) : null, false); if (old != SelectedIndex) RaiseSelected(); }
         }
-        public object SelectedItem { get { var i = SelectedIndex; return i < 0 ? null : ItemList[i]; } set => SelectedIndex = ItemList.IndexOf(value); }
+        // A value typed or set that no item holds is still the combo box's value (an image combo box has no item then).
+        public object SelectedItem { get { var i = SelectedIndex; return i >= 0 ? ItemList[i] : this is ImageComboBoxEdit ? null : EditValue; } set => SelectedIndex = ItemList.IndexOf(value); }
         protected virtual void RaiseSelected() => Properties.RaiseSelectedIndexChanged(this);
         protected override Control CreatePopupContent() => list = MakeList(ItemList, SelectedIndex, Properties.DropDownRows);
         protected internal override object PopupResult() => list != null && list.SelectedIndex >= 0 ? ItemValue(list.SelectedIndex) : EditValue;
