@@ -785,7 +785,7 @@ Partial Public Class frmServer
     End Sub
 
     Private Sub tcUsers_SelectedPageChanged(sender As Object, e As DevExpress.XtraTab.TabPageChangedEventArgs) Handles tcUsers.SelectedPageChanged
-        FillUsers()
+        If Created Then FillUsers()
     End Sub
 
     Private Sub OpenGroup(ByVal gid As String)
@@ -883,7 +883,7 @@ Partial Public Class frmServer
     End Sub
 
     Private Sub tpConcAllUser_SelectedPageChanged(sender As Object, e As DevExpress.XtraTab.TabPageChangedEventArgs) Handles tpConcAllUser.SelectedPageChanged
-        FillConcurrentUsers()
+        If Created Then FillConcurrentUsers()
     End Sub
 #End Region
 

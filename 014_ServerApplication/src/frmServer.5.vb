@@ -531,7 +531,9 @@ Partial Public Class frmServer
 
     ''' <summary>Each page of the tab is read again as it opens.</summary>
     Private Sub tcProfileProperty_SelectedPageChanging(sender As Object, e As DevExpress.XtraTab.TabPageChangingEventArgs) Handles tcProfileProperty.SelectedPageChanging
-        If e.Page Is XtraTabPage1 Then
+        If Not Created Then
+            Exit Sub
+        ElseIf e.Page Is XtraTabPage1 Then
             FillProfile()
         ElseIf e.Page Is XtraTabPage3 Then
             FillProperties()
