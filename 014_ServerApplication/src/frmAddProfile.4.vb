@@ -413,4 +413,39 @@ Partial Public Class frmAddProfile
     Private Shared Function NullIf(ByVal hasValue As Boolean, ByVal value As String) As Object
         Return If(hasValue, CObj(value), DBNull.Value)
     End Function
+
+    ''' <summary>
+    ''' The file-name mapping of the profile (frmPropFlnmMapping), over the indexes now assigned, each given as
+    ''' "id♠name♠description♠data type"; the dialog writes its rows into dtprofMap, which Save_Data stores.
+    ''' </summary>
+    Private Sub btnprofmap_Click(sender As Object, e As EventArgs) Handles btnprofmap.Click
+        Try
+            Dim arrProp As New ArrayList
+            For i As Integer = 0 To gvAssgProp.RowCount - 1
+                arrProp.Add(gvAssgProp.GetRowCellValue(i, "PROPERTYID").ToString & "♠" & gvAssgProp.GetRowCellValue(i, "PROPERTY NAME").ToString & "♠" &
+                            gvAssgProp.GetRowCellValue(i, "DESCRIPTION").ToString & "♠" & gvAssgProp.GetRowCellValue(i, "DATA TYPE").ToString)
+            Next
+            Using frm As New frmPropFlnmMapping(strProfID, arrProp, dtprofMap)
+                frm.ShowDialog(Me)
+            End Using
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If show_error = True Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>Moves the focused assigned index one place up or down; the order is the indexes' sequence on saving.</summary>
+    Private Sub cmdUp_Click(sender As Object, e As EventArgs) Handles cmdUp.Click, cmdDown.Click
+        Dim i As Integer = gvAssgProp.FocusedRowHandle
+        Dim j As Integer = If(sender Is cmdUp, i - 1, i + 1)
+        If i < 0 OrElse j < 0 OrElse j >= dtProp.Rows.Count Then Exit Sub
+        Dim row As Object() = dtProp.Rows(i).ItemArray
+        dtProp.Rows(i).ItemArray = dtProp.Rows(j).ItemArray
+        dtProp.Rows(j).ItemArray = row
+        gvAssgProp.FocusedRowHandle = j
+    End Sub
+
+    Private Sub gdAvailProp_GotFocus(sender As Object, e As EventArgs) Handles gdAvailProp.GotFocus, gdAssgProp.GotFocus, gvAssgProp.GotFocus
+        EnableDisableBtn()
+    End Sub
 End Class
