@@ -1,7 +1,6 @@
 -- Stored procedures of the Melranex database. Run by setup (setupStatus.vb) after DVSBFUN.sql.
 USE [DVSB]
 GO
-
 -- ==== 001 JalraVex: retention (archive / delete) policies ====
 
 -- INTID: 0 the list (AID, POLICYNAME), 1 every policy with the PROFILENAME of its PROFILEID, then PROFILEID/PROFILENAME
@@ -21,7 +20,6 @@ BEGIN
         SELECT * FROM ARC_POLICY WHERE AID = @AID
 END
 GO
-
 -- INTID: 0 insert (a new AID), 1 update, 2 delete.
 CREATE PROCEDURE ARC_SETDATA @INTID SMALLINT, @AID INT, @POLICYNAME NVARCHAR(255), @POLICYTYPE SMALLINT,
     @DELETEOPTION SMALLINT, @DURATION SMALLINT, @DURATIONUNIT SMALLINT, @BASEDON SMALLINT,
@@ -48,7 +46,6 @@ BEGIN
         DELETE FROM ARC_POLICY WHERE AID = @AID
 END
 GO
-
 CREATE PROCEDURE ARC_DELETE @AID INT
 AS
 BEGIN
@@ -56,7 +53,6 @@ BEGIN
     DELETE FROM ARC_POLICY WHERE AID = @AID
 END
 GO
-
 -- ==== 001 JalraVex: e-mail templates and their categories ====
 
 -- The template ID (every template when ID is NULL); UGNAME holds the names of the VISIBILITY IDs.
@@ -71,7 +67,6 @@ BEGIN
     ORDER BY NAME
 END
 GO
-
 -- ID '0000000000' adds a template under a new ID; any other ID updates that template.
 CREATE PROCEDURE ET_ADDEDIT_EMAILTEMPLATE @FROMEMAIL NVARCHAR(255), @TO NVARCHAR(MAX), @BCC NVARCHAR(MAX), @SUBJECT NVARCHAR(MAX),
     @FULLNAME NVARCHAR(255), @EMAIL NVARCHAR(255), @VISIBILITY VARCHAR(MAX), @MESSAGE NVARCHAR(MAX), @ID CHAR(10),
@@ -94,7 +89,6 @@ BEGIN
     SELECT @ID AS ID
 END
 GO
-
 CREATE PROCEDURE ET_DELETEEMAILTEMPLATE @ID CHAR(10)
 AS
 BEGIN
@@ -102,7 +96,6 @@ BEGIN
     DELETE FROM ET_EMAILTEMPLATE_MASTER WHERE ID = @ID
 END
 GO
-
 CREATE PROCEDURE ET_ADDEMAILTEMPLATE_LOG @ID CHAR(10), @FROMEMAIL NVARCHAR(255), @TO NVARCHAR(MAX), @BCC NVARCHAR(MAX),
     @SUBJECT NVARCHAR(MAX), @MESSAGE NVARCHAR(MAX), @EMAILTEMPLATEID CHAR(10), @FLID VARCHAR(MAX), @USERID CHAR(6),
     @FROMNAME NVARCHAR(255)
@@ -113,7 +106,6 @@ BEGIN
     VALUES (@ID, @EMAILTEMPLATEID, @FROMEMAIL, @FROMNAME, @TO, @BCC, @SUBJECT, @MESSAGE, @FLID, @USERID, GETDATE())
 END
 GO
-
 -- CATEGORYID -1 adds a category under a new ID; any other ID renames that category.
 CREATE PROCEDURE ET_ADDEDITEMAILTEMPCATEGORY @CATEGORYID INT, @CATEGORYNAME NVARCHAR(255)
 AS
@@ -128,7 +120,6 @@ BEGIN
         UPDATE ET_EMAILTEMP_CATEGORY SET CATEGORYNAME = @CATEGORYNAME WHERE CATEGORYID = @CATEGORYID
 END
 GO
-
 -- The templates of the category stay, without a category.
 CREATE PROCEDURE ET_DELETEEMAILTEMP_CATEGORY @CATID INT
 AS
@@ -138,7 +129,6 @@ BEGIN
     DELETE FROM ET_EMAILTEMP_CATEGORY WHERE CATEGORYID = @CATID
 END
 GO
-
 -- ==== 001 JalraVex: address book ====
 
 -- INTID: 1 add, 2 delete ID, 3 the user's and the shared entries, 4 edit ID, 5 their companies,
@@ -169,7 +159,6 @@ BEGIN
         SELECT ID, USERID, EMAILID, ENAME, COMPNAME, VISIBILITY FROM EMAILCOLLECTION WHERE ID = @ID
 END
 GO
-
 -- Names a recipient address in every address book entry that holds it.
 CREATE PROCEDURE SHARE_UPDATEEMAIL @EMAILID NVARCHAR(256), @ENAME NVARCHAR(256), @COMPNAME NVARCHAR(256) = NULL
 AS
@@ -178,7 +167,6 @@ BEGIN
     UPDATE EMAILCOLLECTION SET ENAME = @ENAME, COMPNAME = ISNULL(@COMPNAME, COMPNAME) WHERE UPPER(EMAILID) = UPPER(@EMAILID)
 END
 GO
-
 -- ==== 001 JalraVex: flags ====
 
 -- INTID 0 assigns FLAGID to the file or folder (its rules may set the owner), 1 clears it.
@@ -214,7 +202,6 @@ BEGIN
     IF @INTID <> 0 SET @FLAGIMAGEID = 0
 END
 GO
-
 -- INTID: 0 insert (FLAGID returns the new ID), 1 update, 2 delete (the flag is cleared from
 -- files and folders). RESULT returns 1.
 CREATE PROCEDURE FLG_FLAGDETAILS @INTID SMALLINT, @FLAGID INT OUTPUT, @FLGNAME NVARCHAR(255), @FLAGIMAGEID INT,
@@ -247,7 +234,6 @@ BEGIN
     SET @RESULT = 1
 END
 GO
-
 -- INTID: 0 the list (FLAGID, FLGNAME, FLAGIMAGEID), 1 every flag, 2 the flag FLAGID.
 CREATE PROCEDURE GETFLAGDETAILS @INTID SMALLINT, @FLAGID INT = NULL
 AS
@@ -261,7 +247,6 @@ BEGIN
         SELECT * FROM FLAGMASTER WHERE FLAGID = @FLAGID
 END
 GO
-
 -- ==== 001 JalraVex: favourites (MYWORKSPACEDOCS rows with EVENTCODE 1) ====
 
 -- INTID: 0 all, 1 files, 2 folders, 3 files and folders (no saved searches).
@@ -276,7 +261,6 @@ BEGIN
     ORDER BY ORDERNO
 END
 GO
-
 -- INTID: 0 adds the file or folder to the user's favourites (once), 1 removes it.
 CREATE PROCEDURE UPDATEFAVORITE @INTID SMALLINT, @FFID VARCHAR(10), @UID CHAR(6)
 AS
@@ -298,7 +282,6 @@ BEGIN
         DELETE FROM MYWORKSPACEDOCS WHERE USERID = @UID AND FFID = @FFID AND EVENTCODE = 1
 END
 GO
-
 -- ==== 001 JalraVex: upload request links ====
 
 -- INTID: 0 insert, 1 update, 2 resend (the recipients), 3 delete, 4 expire now.
@@ -342,7 +325,6 @@ BEGIN
         UPDATE REQUEST_LINKS SET REQUIREEXPIRY = 1, EXPIRYDATE = DATEADD(DAY, -1, GETDATE()) WHERE TOKENID = @TOKENID
 END
 GO
-
 -- INTID: 0 the creator's live links, 1 the creator's expired links, 2 the link TOKENID,
 -- 3 the files uploaded through TOKENID.
 CREATE PROCEDURE REQUEST_LISTING @INTID SMALLINT, @CREATEDBY CHAR(6) = NULL, @TOKENID NVARCHAR(255) = NULL
@@ -361,7 +343,6 @@ BEGIN
         ORDER BY R.CREATIONDATE DESC
 END
 GO
-
 CREATE PROCEDURE REQUEST_ADDHISTORY @TOKENID NVARCHAR(255), @FILENAME NVARCHAR(MAX), @COMMENTS NVARCHAR(MAX), @SENDER NVARCHAR(256),
     @EMAIL NVARCHAR(256), @COMPANY NVARCHAR(256), @IPADDRESS VARCHAR(50), @CITY NVARCHAR(100), @REGION NVARCHAR(100),
     @COUNTRY NVARCHAR(100)
@@ -372,7 +353,6 @@ BEGIN
     VALUES (@TOKENID, @FILENAME, @COMMENTS, @SENDER, @EMAIL, @COMPANY, @IPADDRESS, @CITY, @REGION, @COUNTRY, GETDATE())
 END
 GO
-
 -- The uploads through TOKENID, or through every link of USERID when TOKENID is NULL.
 CREATE PROCEDURE REQUEST_LINKHISTORY @USERID CHAR(6) = NULL, @TOKENID NVARCHAR(255) = NULL
 AS
@@ -383,7 +363,6 @@ BEGIN
     ORDER BY H.UPLOADDATE DESC
 END
 GO
-
 -- ==== 001 JalraVex: share links ====
 
 -- INTID: 0 insert, 1 update, 2 resend (the recipients), 3 delete, 4 expire now.
@@ -422,7 +401,6 @@ BEGIN
         UPDATE SHARE_LINKS SET EXPIRY = 1, EXPIRYDATE = DATEADD(DAY, -1, GETDATE()) WHERE TOKENID = @TOKENID
 END
 GO
-
 -- INTID: 0 the user's live links, 1 the user's expired links, 2 the link TOKENID, 3 the files
 -- shared through TOKENID. CHECKEDOUT names a shared file that is checked out ('' when none).
 CREATE PROCEDURE SHARE_LISTING @INTID SMALLINT, @USERID CHAR(6) = NULL, @TOKENID NVARCHAR(255) = NULL
@@ -452,7 +430,6 @@ BEGIN
     END
 END
 GO
-
 CREATE PROCEDURE SHARE_ADDHISTORY @TOKENID NVARCHAR(255), @FILEID VARCHAR(10), @RECIPIENT NVARCHAR(256), @EMAIL NVARCHAR(256),
     @COMPANY NVARCHAR(256), @IPADDRESS VARCHAR(50), @CITY NVARCHAR(100), @REGION NVARCHAR(100), @COUNTRY NVARCHAR(100),
     @TTYPE SMALLINT
@@ -463,7 +440,6 @@ BEGIN
     VALUES (@TOKENID, @FILEID, @RECIPIENT, @EMAIL, @COMPANY, @IPADDRESS, @CITY, @REGION, @COUNTRY, @TTYPE, GETDATE())
 END
 GO
-
 -- The accesses through TOKENID, or through every link of USERID when TOKENID is NULL.
 CREATE PROCEDURE SHARE_LINKHISTORY @USERID CHAR(6) = NULL, @TOKENID NVARCHAR(255) = NULL
 AS
@@ -475,7 +451,6 @@ BEGIN
     ORDER BY H.ACCESSDATE DESC
 END
 GO
-
 -- ==== 001 JalraVex: shared spaces ====
 
 CREATE PROCEDURE SHAREDSPACE_GETENTRYDETAILS @SHAREDSPACEID VARCHAR(10)
@@ -485,7 +460,6 @@ BEGIN
     SELECT * FROM SHARED_SPACE WHERE SHAREDSPACEID = @SHAREDSPACEID
 END
 GO
-
 -- MODE: 0 the spaces shared with USERID, 1 the spaces USERID shared. With PARENTID, the
 -- folders and files under that shared folder.
 CREATE PROCEDURE SHAREDSPACE_LISTING @MODE INT, @USERID CHAR(6), @PARENTID VARCHAR(10) = NULL
@@ -506,7 +480,6 @@ BEGIN
         ORDER BY S.CREATEDDATE DESC
 END
 GO
-
 -- MODEID: 0 new (SHAREDSPACEID returns the new ID), 1 edit, 2 takes SHAREDWITH off the
 -- space's users, 3 delete.
 CREATE PROCEDURE SHAREDSPACE_SAVEUPDATE @MODEID INT, @SHAREDSPACEID VARCHAR(10) OUTPUT, @FILEFOLDERID NVARCHAR(MAX),
@@ -536,7 +509,6 @@ BEGIN
         WHERE SHAREDSPACEID = @SHAREDSPACEID AND LEN(SHAREDWITH) > 1
 END
 GO
-
 CREATE PROCEDURE SHAREDSPACE_GETCHILDFOLDERFILES @FOLDERID VARCHAR(10)
 AS
 BEGIN
@@ -546,7 +518,6 @@ BEGIN
     SELECT FILEID, FILENAME FROM CONTAINER WHERE FOLDERID = @FOLDERID AND FILEDELETEFLAG <> 'Y'
 END
 GO
-
 -- ==== 001 JalraVex: saved reports ====
 
 -- CATEGORYID '0000000000' adds a category under a new ID; any other ID renames that category.
@@ -564,7 +535,6 @@ BEGIN
         UPDATE REPORT_CATEGORY SET CATEGORYNAME = @CATEGORYNAME WHERE CATEGORYID = @CATEGORYID
 END
 GO
-
 -- The reports of the category stay, without a category.
 CREATE PROCEDURE DELETECATEGORY @CATID CHAR(10)
 AS
@@ -574,7 +544,6 @@ BEGIN
     DELETE FROM REPORT_CATEGORY WHERE CATEGORYID = @CATID
 END
 GO
-
 -- Writes the profile criteria and the columns of a report: the criteria come as lists ended and
 -- separated by ♠, the columns as lists ended and separated by commas, item N of each list
 -- belonging together.
@@ -622,7 +591,6 @@ BEGIN
     END
 END
 GO
-
 CREATE PROCEDURE ADDREPORT @REPORTNAME NVARCHAR(255), @REPORTDESC NVARCHAR(MAX) = NULL, @CONDFLG VARCHAR(5) = NULL, @SFNAME CHAR(1) = NULL,
     @SDESC CHAR(1) = NULL, @SCONT CHAR(1) = NULL, @SVERSION CHAR(1) = NULL, @SNOTE CHAR(1) = NULL, @SPATH NVARCHAR(MAX) = NULL, @FILECREATED VARCHAR(50) = NULL,
     @CHECKEDBY VARCHAR(6) = NULL, @FROM_DT VARCHAR(30) = NULL, @THROUGH_DT VARCHAR(30) = NULL, @FILEMODE VARCHAR(50) = NULL, @DAYS INT = NULL,
@@ -651,7 +619,6 @@ BEGIN
         @COLUMNPROPERTYVALUES, @COLUMNORDERINDEX, @COLUMNWIDTH, @SOWNER
 END
 GO
-
 CREATE PROCEDURE EDITREPORT @REPORTID CHAR(10), @REPORTNAME NVARCHAR(255), @REPORTDESC NVARCHAR(MAX) = NULL, @CONDFLG VARCHAR(5) = NULL,
     @SFNAME CHAR(1) = NULL, @SDESC CHAR(1) = NULL, @SCONT CHAR(1) = NULL, @SVERSION CHAR(1) = NULL, @SNOTE CHAR(1) = NULL, @SPATH NVARCHAR(MAX) = NULL,
     @FILECREATED VARCHAR(50) = NULL, @CHECKEDBY VARCHAR(6) = NULL, @FROM_DT VARCHAR(30) = NULL, @THROUGH_DT VARCHAR(30) = NULL, @FILEMODE VARCHAR(50) = NULL,
@@ -678,7 +645,6 @@ BEGIN
         @COLUMNPROPERTYVALUES, @COLUMNORDERINDEX, @COLUMNWIDTH, @SOWNER
 END
 GO
-
 CREATE PROCEDURE DELETEREPORT @REPID CHAR(10)
 AS
 BEGIN
@@ -688,7 +654,6 @@ BEGIN
     DELETE FROM REPORT_MASTER WHERE REPORTID = @REPID
 END
 GO
-
 -- Three tables: the report, its profile criteria, its columns.
 CREATE PROCEDURE REPORT_GETALL @REPID CHAR(10)
 AS
@@ -706,7 +671,6 @@ BEGIN
     WHERE RC.REPORTID = @REPID ORDER BY RC.ORDERID
 END
 GO
-
 -- ==== 001 JalraVex: search ====
 
 -- The words of the full-text index that match the LIKE pattern STRSEARCH.
@@ -718,7 +682,6 @@ BEGIN
     WHERE DISPLAY_TERM LIKE @STRSEARCH
 END
 GO
-
 -- STRSEARCH is the statement that JalraVex.Search builds: an INSERT of the found files or
 -- folders into #MYTABLESEARCH. IDNAMEPATH is the ID, '>' and the path of each row. For a report
 -- (BLNREPORT 1) a second table holds the index values of the report's columns for the rows found.
@@ -740,7 +703,6 @@ BEGIN
     DROP TABLE #MYTABLESEARCH
 END
 GO
-
 -- ==== 001 JalraVex: signature requests ====
 
 -- The lists come in item order, joined by commas (sub-tokens, orders, statuses, file IDs) or by
@@ -820,7 +782,6 @@ BEGIN
     END
 END
 GO
-
 -- Four tables: the request (with the sender's name), its recipients in order, its files and its
 -- history. FLAG 1 leaves out the history entries marked deleted.
 CREATE PROCEDURE SIGNREQUEST_GETALLDETAILS @TOKENID NVARCHAR(255), @FLAG SMALLINT = 0
@@ -837,7 +798,6 @@ BEGIN
     ORDER BY H.ACTIVITYDATE
 END
 GO
-
 -- Marks the request completed (STATUS 2) and returns it.
 CREATE PROCEDURE SIGNREQUEST_COMPLETED @TOKENID NVARCHAR(255)
 AS
@@ -847,7 +807,6 @@ BEGIN
     SELECT * FROM SIGNREQUEST_MASTER WHERE TOKENID = @TOKENID
 END
 GO
-
 -- Marks the request cancelled (STATUS 3) by its sender.
 CREATE PROCEDURE SIGNREQUEST_CANCEL @TOKENID NVARCHAR(255), @USERID CHAR(6)
 AS
@@ -856,7 +815,6 @@ BEGIN
     UPDATE SIGNREQUEST_MASTER SET STATUS = 3, LASTACTIVITYDATE = GETDATE() WHERE TOKENID = @TOKENID AND USERID = @USERID
 END
 GO
-
 -- INTID 0 the sender's open requests, 1 those expired within the last DAYS days (any, when
 -- DAYS is 0); DOCUMENTID lists the files, FILENAME names the first.
 CREATE PROCEDURE SIGNREQUEST_LISTING @INTID SMALLINT, @USERID CHAR(6), @TOKENID NVARCHAR(255) = NULL, @DAYS INT = 0
@@ -875,7 +833,6 @@ BEGIN
     ORDER BY M.CREATED_DATE DESC
 END
 GO
-
 -- Sends the request again to its current recipient (the first, in order, who has not signed);
 -- RECP_EMAILID returns that recipient's address.
 CREATE PROCEDURE SIGNREQUEST_RESENDLINK @TOKENID NVARCHAR(255), @USERID CHAR(6), @RECP_EMAILID NVARCHAR(255) OUTPUT
@@ -890,7 +847,6 @@ BEGIN
     UPDATE SIGNREQUEST_MASTER SET LASTACTIVITYDATE = GETDATE() WHERE TOKENID = @TOKENID AND USERID = @USERID
 END
 GO
-
 -- SUBTOKENID_RECP returns the sub-token of the first recipient, in order, who has not signed.
 CREATE PROCEDURE SIGNREQUEST_CURRENTRECP @TOKENID NVARCHAR(255), @SUBTOKENID_RECP NVARCHAR(255) OUTPUT
 AS
@@ -901,7 +857,6 @@ BEGIN
     WHERE TOKENID = @TOKENID AND STATUS <> 2 ORDER BY RECP_ORDER
 END
 GO
-
 CREATE PROCEDURE SIGNREQUEST_DELETE @TOKENID NVARCHAR(255)
 AS
 BEGIN
@@ -913,7 +868,6 @@ BEGIN
     DELETE FROM SIGNREQUEST_MASTER WHERE TOKENID = @TOKENID
 END
 GO
-
 -- Saves a template: a new one (no or unknown TEMPLATEID) under a new ID, else the one given.
 CREATE PROCEDURE SIGNREQUEST_CREATENEWSIGNTEMPLATE @TEMPLATEID CHAR(10), @TEMPLATENAME NVARCHAR(255), @USERID CHAR(6),
     @REQPSWD BIT, @PASSWORD NVARCHAR(150), @EXPIRY BIT, @EXPIRYDATE DATE, @NOTIFY VARCHAR(MAX), @MESSAGE NVARCHAR(MAX),
@@ -939,7 +893,6 @@ BEGIN
     END
 END
 GO
-
 CREATE PROCEDURE SIGNREQUEST_DELETETEMPLATE @TEMPLATEID CHAR(10)
 AS
 BEGIN
@@ -947,7 +900,6 @@ BEGIN
     DELETE FROM SIGNREQUEST_TEMPLATE WHERE TEMPLATEID = @TEMPLATEID
 END
 GO
-
 -- The template, with NOTIFYUNAMES naming the users of NOTIFY.
 CREATE PROCEDURE SIGNREQUEST_LOADTEMPLATEDETAILS @TEMPID CHAR(10)
 AS
@@ -956,7 +908,6 @@ BEGIN
     SELECT T.*, DBO.GETNAMELIST(T.NOTIFY) AS NOTIFYUNAMES FROM SIGNREQUEST_TEMPLATE T WHERE T.TEMPLATEID = @TEMPID
 END
 GO
-
 -- ==== 001 JalraVex: eForms ====
 
 -- RESULT returns the next version number of the filled forms of FORMID.
@@ -967,7 +918,6 @@ BEGIN
     SELECT @RESULT = CONVERT(NVARCHAR(100), ISNULL(MAX(VERSIONNO), 0) + 1) FROM EFORM_SAVEFILLEDFORM WHERE FORMID = @FORMID
 END
 GO
-
 -- ==== 001 JalraVex: workflow ====
 
 -- The valid workflows the user may start on a document of the profile: those open to every
@@ -984,7 +934,6 @@ BEGIN
     ORDER BY W.WFNAME
 END
 GO
-
 -- ==== 006 dvEForms ====
 
 -- MODE 0 adds a category, 1 renames CATEGORYID, 2 deletes it.
@@ -1001,7 +950,6 @@ BEGIN
         DELETE FROM EFORM_CATEGORY WHERE CATEGORYID = @CATEGORYID
 END
 GO
-
 -- Saves the designer's form. MODE 0 adds it under a new FORMID ('EF' and 8 digits), 1 updates FORMID. CREATEVERSION 1
 -- adds a version (VERSIONNO, VERSIONNOTES, TABLEDETAILS) and makes it current; 0 rewrites the fields of version VID.
 CREATE PROCEDURE EFORM_SAVETEMPLATE @MODE INT, @FORMID NVARCHAR(10), @FORMNAME NVARCHAR(100), @FORMDESC NVARCHAR(500),
@@ -1040,7 +988,6 @@ BEGIN
         UPDATE EFORM_VERSIONS SET TABLEDETAIL = @TABLEDETAILS WHERE VERSIONID = @VID AND FORMID = @FORMID
 END
 GO
-
 -- The form with its current version (TABLEDETAIL), then all its versions.
 CREATE PROCEDURE EFORM_DATADETAILS @FORMID NVARCHAR(10)
 AS
@@ -1055,7 +1002,6 @@ BEGIN
     SELECT VERSIONID, VERSIONNO, VERSIONNOTES, VERSIONDATE FROM EFORM_VERSIONS WHERE FORMID = @FORMID ORDER BY VERSIONID
 END
 GO
-
 -- Makes version VERSIONID of the form current again, as a new version numbered VERSIONNO with VERSIONNOTES.
 CREATE PROCEDURE EFORM_MAKEASCURRENTVERSION @FORMID NVARCHAR(10), @VERSIONID INT, @VERSIONNO NVARCHAR(256),
     @VERSIONNOTES NVARCHAR(256)
@@ -1070,7 +1016,6 @@ BEGIN
     UPDATE EFORM_MASTER SET VERSIONID = @NUM WHERE FORMID = @FORMID
 END
 GO
-
 -- The ID of the folder FOLDERNAME under FOLDERHEADER (a cabinet when FOLDERHEADER is NULL); '' when there is none.
 CREATE PROCEDURE FOLDEREXISTS @FOLDERNAME NVARCHAR(255), @FOLDERHEADER CHAR(10)
 AS
@@ -1085,7 +1030,6 @@ BEGIN
     SELECT @ID
 END
 GO
-
 -- ==== 018 dvWorkflow ====
 
 -- frmCopyWF.cmdOK_Click: WF_CREATEWORKFLOWBYID copies workflow @WFID under the name @WFNAME: the WFMASTER row, its steps and their
@@ -1190,7 +1134,6 @@ BEGIN
     DROP TABLE #TRANSMAP
 END
 GO
-
 -- ==== 019 EmailSetup ====
 
 -- EmailSetup.UpdateAlertFlag, EmailAlert.UpdateAlertFlag (and 017, 023): one setting's value and parameter.
@@ -1203,7 +1146,6 @@ BEGIN
     UPDATE SERVERSETTINGS SET TAGVAL = @TAGVAL, TAGPARAM = @TAGPARAM WHERE TAGNAME = @TAGNAME
 END
 GO
-
 -- ==== 032 dvWFHistory ====
 
 -- The runs (first result) and their steps with the actions taken on them (second result) that CRITERIA selects.
@@ -1226,7 +1168,6 @@ BEGIN
         REPLACE(@FROM, 'LEFT OUTER JOIN WFINSTANCEDDETAILS_LOG', 'INNER JOIN WFINSTANCEDDETAILS_LOG') + @CRITERIA)
 END
 GO
-
 -- ==== 035 EmailLog ====
 
 -- The template mails logged by ET_ADDEMAILTEMPLATE_LOG: those of @USERID, or all when @USERID is empty.
@@ -1245,7 +1186,6 @@ BEGIN
     ORDER BY L.LOGDATE DESC
 END
 GO
-
 -- The alert mails of EMAILALERTQUEUE with status @SENDSTATUS ('FAIL' for the failed-alert log), newest first;
 -- SHOWATTACHMENT is 1 when the mail has attachments.
 CREATE PROCEDURE GET_EMAILALERTQUEUELOG @SENDSTATUS VARCHAR(20)
@@ -1260,7 +1200,6 @@ BEGIN
     ORDER BY SRDATETIME DESC, EMAILALERTID DESC
 END
 GO
-
 -- ==== 039 DVUser ====
 
 CREATE PROCEDURE GETADSETTINGSDATA
@@ -1270,7 +1209,6 @@ BEGIN
     SELECT ADENABLED, ADDOMAIN, ADSERVER, ADPORT, ADUSER, ADPASSWORD FROM ADSETTINGS
 END
 GO
-
 CREATE PROCEDURE UPDATEADSETTINGS @ENABLED BIT = 0, @DOMAIN NVARCHAR(255) = NULL, @SERVERNAME NVARCHAR(255) = NULL,
     @PORT NVARCHAR(10) = NULL, @USER NVARCHAR(255) = NULL, @PASSWORD NVARCHAR(MAX) = NULL
 AS
@@ -1284,7 +1222,6 @@ BEGIN
         VALUES (@ENABLED, @DOMAIN, @SERVERNAME, @PORT, @USER, @PASSWORD)
 END
 GO
-
 -- INTID 1 adds the user (a new UID comes back), 2 updates UID; the password is changed only on adding
 -- (FrmChangePassword changes it later). FOLDERLIST holds 10-character folder ids, URIGHT 3 characters a folder.
 CREATE PROCEDURE UPDATE_EXTUSER @INTID INT, @UNAME NVARCHAR(255), @UPASS NVARCHAR(MAX), @UFULLNAME NVARCHAR(255),
@@ -1314,7 +1251,6 @@ BEGIN
     END
 END
 GO
-
 -- The user (USERNAME, FULLNAME, USERDESC, EMAIL, OVERRIDEUSER, ACTIVE), then its folders (FOLDERID, FOLDERNAME,
 -- LOCATION: the name path below the root, IDPATH: the id path, URIGHTS).
 CREATE PROCEDURE GETEXTUSERDATA @UID CHAR(6)
@@ -1334,7 +1270,6 @@ BEGIN
     SELECT FOLDERID, FOLDERNAME, LOCATION, IDPATH, URIGHTS FROM @F
 END
 GO
-
 CREATE PROCEDURE GETUSERLOGMASTER
 AS
 BEGIN
@@ -1344,7 +1279,6 @@ BEGIN
     ORDER BY L.TIME DESC
 END
 GO
-
 -- Logged-in users with the computer, address and time of their last successful login. USERID must stay the sixth
 -- column and COMPUTERNAME the second: DVUserLog reads them by position.
 CREATE PROCEDURE CONNECTEDUSERS
@@ -1360,7 +1294,6 @@ BEGIN
     ORDER BY U.USERNAME
 END
 GO
-
 -- ==== 055 OpenVault ====
 
 -- 1 when user UID has right RIGHTID (1-based position in URIGHTS) on the file or folder FLFDID, else 0. Owners and
@@ -1388,7 +1321,6 @@ BEGIN
     SELECT CASE WHEN @R = 'Y' THEN 1 ELSE 0 END
 END
 GO
-
 -- Cabinets (INTID 1: folders under the root '0') or the folders in folder FLID (INTID 2), then the security rows of
 -- the listed folders.
 CREATE PROCEDURE SELECTDRFL @INTID SMALLINT, @FLID VARCHAR(10), @UID CHAR(6)
@@ -1408,7 +1340,6 @@ BEGIN
     WHERE SECURITYID IN (SELECT SECURITYID FROM FOLDERSTRUCTURE WHERE FOLDERHEADER = @PARENT AND FOLDERDELETEFLAG = 'N')
 END
 GO
-
 -- The list of the picker, then the security rows of the listed items. INTID 3: folders and files in folder FID;
 -- 10/11: the user's favourite folders/files; 5: files checked out to the user; 12/13/14: the user's files last
 -- created/accessed/modified (ACDATE: last access). VIEW, STARTNO and ENDNO (paging) are not used here.
@@ -1461,7 +1392,6 @@ BEGIN
     DROP TABLE #FF
 END
 GO
-
 -- The icons of the folder icon list (ICONID, ICON bytes).
 CREATE PROCEDURE ICONLIST
 AS
@@ -1470,7 +1400,6 @@ BEGIN
     SELECT ICONID, ICON FROM ICONMASTER ORDER BY ICONID
 END
 GO
-
 -- Runs the lookup query of a dependent or dynamic index (EXT_PROFILE_DETAIL.QUERY, written by the administrator).
 CREATE PROCEDURE GETVALUES @QUERY NVARCHAR(MAX)
 AS
@@ -1479,7 +1408,6 @@ BEGIN
     EXEC (@QUERY)
 END
 GO
-
 -- The picker's quick search: names LIKE SRCHQUERY, everywhere (FOLDERID NULL, LOOKINFOR 0) or below folder
 -- FOLDERID; SEARCHFILEFOLDER 0 files and folders, 1 files, 2 folders, else nothing. PATH is the parent's name path.
 CREATE PROCEDURE SEARCH_OPENVAULT @SRCHQUERY NVARCHAR(MAX), @LOOKINFOR SMALLINT, @SEARCHFILEFOLDER SMALLINT, @FOLDERID VARCHAR(10) = NULL, @UID CHAR(6)
@@ -1501,7 +1429,6 @@ BEGIN
     DROP TABLE #S
 END
 GO
-
 -- ==== 056 ProfileProperty ====
 
 -- The profiles of the picker (INTID 2 folder profiles, 10 profiles of a file's folder, 20 all profiles; DEFAULTPROFILE
@@ -1549,7 +1476,6 @@ BEGIN
     END
 END
 GO
-
 -- Writes the index values of file or folder FILEID: PROPERTYID and PROPERTYVALUE are lists ended by '♠' in the same
 -- order ('5♠7♠' and 'x♠y♠'); the item takes profile PROFILEID.
 CREATE PROCEDURE UPDATEFILEFOLDERPROPERTY @PROPERTYID NVARCHAR(MAX), @PROPERTYVALUE NVARCHAR(MAX), @FILEID VARCHAR(10),
@@ -1580,7 +1506,6 @@ BEGIN
         UPDATE FOLDERSTRUCTURE SET PROFID = @PROFILEID, FOLDERMODIFIEDDATE = GETDATE() WHERE FOLDERID = @FILEID
 END
 GO
-
 -- One audit row for file or folder FILEIDS.
 CREATE PROCEDURE ADDAUDITEVENT @FILEIDS VARCHAR(10), @USERID CHAR(6), @EVENT INT, @FLG INT = 2, @REMARKS NVARCHAR(MAX) = NULL,
     @ACCESS INT = 0
@@ -1590,7 +1515,6 @@ BEGIN
     INSERT INTO AUDITEVENT (FILEID, USERID, EVENT, EVENTTIME, REMARKS) VALUES (@FILEIDS, @USERID, @EVENT, GETDATE(), @REMARKS)
 END
 GO
-
 -- Saves index values as a recent entry or favourite of the user (INTID 0 a new one; the same values again only
 -- refresh its date), or changes saved entry INTID.
 CREATE PROCEDURE META_SETDATA @INTID INT, @USERID CHAR(6), @DISPLAYVALUE NVARCHAR(MAX), @ACTUALVALUE NVARCHAR(MAX),
@@ -1609,7 +1533,6 @@ BEGIN
             PROFILEID = @PROFILEID, MODIFIEDDATE = GETDATE() WHERE INTID = @INTID
 END
 GO
-
 -- The user's saved index values for frmFillMetadata, favourites first, newest first.
 CREATE PROCEDURE META_GETDATA @USERID CHAR(6)
 AS
@@ -1619,7 +1542,6 @@ BEGIN
     ORDER BY FILLINGTYPE DESC, MODIFIEDDATE DESC
 END
 GO
-
 -- Adds a value to the list of a static index; PVID returns its PID.
 CREATE PROCEDURE AddStaticValue @PROPID CHAR(6), @PROPVAL NVARCHAR(500), @PVID INT OUTPUT
 AS
@@ -1629,7 +1551,6 @@ BEGIN
     INSERT INTO PROPERTYVALUE (PROPERTYID, PROPERTYVALUE, PID) VALUES (@PROPID, @PROPVAL, @PVID)
 END
 GO
-
 -- A renamed static value: files and folders holding the old value of index PRID take the new one.
 CREATE PROCEDURE PRO_UPDATEINDEXES @PRID VARCHAR(6), @POLDVALUE NVARCHAR(MAX), @PNEWVALUE NVARCHAR(MAX)
 AS
@@ -1639,7 +1560,6 @@ BEGIN
     UPDATE FOLDERPROPERTIES SET PROPERTYVALUE = @PNEWVALUE WHERE PROPERTYID = @PRID AND PROPERTYVALUE = @POLDVALUE
 END
 GO
-
 -- 1 when user UID has application right RIGHTFLAG, by itself or through one of its groups (GR0001 has every right).
 CREATE PROCEDURE APPLICATIONRIGHT @UID CHAR(6), @RIGHTFLAG INT
 AS
@@ -1654,7 +1574,6 @@ BEGIN
         SELECT 0
 END
 GO
-
 -- ==== 007 dvFilenameTemplate, 053 dvFilenameTemplateListing, 013 SylaLin: file-name templates ====
 
 -- INTID 1: the templates (type 2) of every profile that USERID may see: its own and the public ones, with the
@@ -1678,7 +1597,6 @@ BEGIN
         ORDER BY TEMPLATETYPE, CREATED DESC
 END
 GO
-
 -- INTID 0: a new template (a recent name already saved by the same user for the profile only gets a new date);
 -- INTID 1: changes template FILETEMPLATEID.
 CREATE PROCEDURE FNT_SAVEDATA @INTID SMALLINT, @FILETEMPLATEID INT = NULL, @USERID CHAR(6), @TEMPLATETYPE SMALLINT,
@@ -1702,7 +1620,6 @@ BEGIN
         WHERE FILETEMPLATEID = @FILETEMPLATEID
 END
 GO
-
 CREATE PROCEDURE FNT_DELETE @FILETEMPLATEID INT
 AS
 BEGIN
@@ -1710,7 +1627,6 @@ BEGIN
     DELETE FROM FILENAMETEMPLATE WHERE FILETEMPLATEID = @FILETEMPLATEID
 END
 GO
-
 -- ==== 030 dvDocID (also 023 dvDocIDEdit) ====
 
 -- Sets the global counter to start from @STARTFROM (a whole number as text).
@@ -1724,7 +1640,6 @@ BEGIN
         INSERT INTO DOCIDSETTINGS (CABINETID, STARTFROM, CURRENTPOSITION) VALUES ('FD99999999', @STARTFROM, CAST(@STARTFROM AS BIGINT))
 END
 GO
-
 -- ==== 054 IndexRelations ====
 
 CREATE PROCEDURE DELETEINDEXRELATIONRULE @INDEXRELATIONID CHAR(10)
@@ -1734,7 +1649,6 @@ BEGIN
     DELETE FROM INDEXRELATIONRULES WHERE INDEXRELATIONID = @INDEXRELATIONID
 END
 GO
-
 -- ==== 039 DVUser (second part): DV users, directory users and groups, the login settings (also 023) ====
 
 -- How many live users (internal or external) other than UID are named UNAME, ignoring case.
@@ -1747,7 +1661,6 @@ BEGIN
     SELECT @N + COUNT(*) FROM EXTERNALUSER WHERE DELFLAG = '1' AND UPPER(USERNAME) = UPPER(@UNAME)
 END
 GO
-
 -- How many groups other than GID are named GNAME, ignoring case.
 CREATE PROCEDURE CHECKGROUPNAME @GNAME NVARCHAR(255), @GID CHAR(6) = NULL
 AS
@@ -1756,7 +1669,6 @@ BEGIN
     SELECT COUNT(*) FROM GROUPMASTER WHERE UPPER(GROUPNAME) = UPPER(@GNAME) AND GROUPID <> ISNULL(@GID, '')
 END
 GO
-
 -- The groups (GROUPID, GROUPNAME), the user, and the user's groups (GROUPID).
 CREATE PROCEDURE GETUSERDATA @UID CHAR(6)
 AS
@@ -1768,7 +1680,6 @@ BEGIN
     SELECT GROUPID FROM USERGROUP WHERE USERID = @UID
 END
 GO
-
 -- INTID 1 adds the user (a new UID comes back), 2 updates UID; the password is set only on adding
 -- (FrmChangePassword changes it later). GID lists the user's groups, each id followed by a comma.
 CREATE PROCEDURE UPDATEUSER @INTID INT, @AUTHTYPE BIT, @UNAME NVARCHAR(255), @UPASS NVARCHAR(MAX),
@@ -1800,7 +1711,6 @@ BEGIN
     END
 END
 GO
-
 -- The live users (USERID, USERNAME, READONLYUSER), the group, and its members (USERID, USERNAME).
 CREATE PROCEDURE GETGROUPDATA @GUID CHAR(6)
 AS
@@ -1811,7 +1721,6 @@ BEGIN
     SELECT U.USERID, U.USERNAME FROM USERGROUP G JOIN USERMASTER U ON U.USERID = G.USERID WHERE G.GROUPID = @GUID
 END
 GO
-
 -- INTID 1 adds the group (a new GID comes back), 2 updates GID. UID lists the members, each id followed by
 -- a comma; APPLYALL also gives every member the group's application rights.
 CREATE PROCEDURE UPDATEGROUP @INTID INT, @GNAME NVARCHAR(255), @GDESC NVARCHAR(MAX), @UID VARCHAR(MAX),
@@ -1841,7 +1750,6 @@ BEGIN
         UPDATE USERMASTER SET APPRIGHT = @APPRIGHT WHERE USERID IN (SELECT USERID FROM USERGROUP WHERE GROUPID = @GID)
 END
 GO
-
 -- ==== 041 CustomFieldsControl ====
 
 -- Replaces the custom field values of a record with the pairs of two lists, each entry ended by a spade
@@ -1869,7 +1777,6 @@ BEGIN
     END
 END
 GO
-
 -- ==== 034 obveFen (automatic e-mail job wizard) and EmailJobConfig (052) ====
 
 -- MODE 0: the jobs (the Server Manager's and the web client's job lists). MODE 1: job JOBID as three result sets,
@@ -1892,7 +1799,6 @@ BEGIN
     SELECT ATTACHMENTID, ATTACHMENTNAMEPATH FROM EMAILJOBATTACHMENTS WHERE JOBID = @JOBID
 END
 GO
-
 -- MODE 0 adds a job (a new JOBID), any other MODE updates job JOBID. ATTACHFILENAMEPATH is the comma-separated list
 -- of attachment ids; they replace the job's attachments. Returns (and sets) the job's id.
 CREATE PROCEDURE UPDATE_EMAILJOBTEMPLATECONFIG @MODE INT, @JOBID INT = NULL OUTPUT, @ISENABLE BIT = 1,
@@ -1949,7 +1855,6 @@ BEGIN
     RETURN @JOBID
 END
 GO
-
 -- One attachment row of job JOBID; FLAG 0 (the first of a save) first clears the job's attachments.
 CREATE PROCEDURE UPDATEATTACHMENTS @JOBID INT, @FLAG INT, @ATTACHMENTID NVARCHAR(4000), @ATTACHMENTNAMEPATH NVARCHAR(4000)
 AS
@@ -1959,7 +1864,6 @@ BEGIN
     INSERT INTO EMAILJOBATTACHMENTS (JOBID, ATTACHMENTID, ATTACHMENTNAMEPATH) VALUES (@JOBID, @ATTACHMENTID, @ATTACHMENTNAMEPATH)
 END
 GO
-
 -- ==== 014 ServerApplication: OCR summary ====
 
 -- The OCR tab and frmOCRSummary. CONTAINER.OCR_FLAG holds the OCR enum of 009/042: 0 scan not to OCR, 1 scan to OCR,
@@ -1997,7 +1901,6 @@ BEGIN
         ORDER BY FILENAME
 END
 GO
-
 -- ==== 045 dvScheduleBackup ====
 
 -- The integrity check before a scheduled backup. The caller reads the count of rows affected: 0 when DBCC CHECKDB
@@ -2012,7 +1915,6 @@ BEGIN
     DROP TABLE #CHECKDB
 END
 GO
-
 -- ==== 002 EmailAlertService ====
 
 -- The e-mail alerts whose digest is due, with the user's name and address.
@@ -2026,7 +1928,6 @@ BEGIN
     WHERE E.DUEDATE IS NULL OR E.DUEDATE <= GETDATE()
 END
 GO
-
 -- Sets the alert's next due date: FREQDAY days (a week for 'Weekly') after now.
 CREATE PROCEDURE UPDATEEMAILALERTSETTING @EMAILALERTID VARCHAR(10), @ANAME NVARCHAR(255), @FREQTYPE VARCHAR(50),
     @FREQDAY NVARCHAR(10), @FREQTIME NVARCHAR(50), @USEREMAIL NVARCHAR(255)
@@ -2038,7 +1939,6 @@ BEGIN
     WHERE EMAILALERTID = @EMAILALERTID
 END
 GO
-
 CREATE PROCEDURE GET_EMAILALERTEVENTS @EMAILALERTID VARCHAR(10)
 AS
 BEGIN
@@ -2046,7 +1946,6 @@ BEGIN
     SELECT FILEPATH, USERNAME, EVENTTIME, EVENT, REMARKS FROM EMAILALERTEVENTS WHERE EMAILALERTID = @EMAILALERTID ORDER BY EVENTTIME
 END
 GO
-
 CREATE PROCEDURE DELETEEMAILALERTEVENTS @EMAILALERTID VARCHAR(10)
 AS
 BEGIN
@@ -2054,7 +1953,6 @@ BEGIN
     DELETE FROM EMAILALERTEVENTS WHERE EMAILALERTID = @EMAILALERTID
 END
 GO
-
 -- Queues one mail (EMAILALERTID names what it is for: an alert id, SCHDBKP ...).
 CREATE PROCEDURE ADDEMAILALERTQUEUE @EMAILALERTID VARCHAR(20), @EMAILFROM NVARCHAR(500), @EMAILTO NVARCHAR(MAX),
     @EMAILCC NVARCHAR(MAX), @EMAILBCC NVARCHAR(MAX), @EMAILSUBJECT NVARCHAR(MAX), @EMAILBODY NVARCHAR(MAX), @ATTACHFILEID NVARCHAR(MAX)
@@ -2065,7 +1963,6 @@ BEGIN
     VALUES (@EMAILFROM, @EMAILTO, @EMAILCC, @EMAILBCC, @EMAILSUBJECT, @EMAILBODY, @ATTACHFILEID, 'PENDING')
 END
 GO
-
 CREATE PROCEDURE GET_EMAILALERTQUEUE @SENDSTATUS VARCHAR(20)
 AS
 BEGIN
@@ -2074,7 +1971,6 @@ BEGIN
     FROM EMAILALERTQUEUE WHERE SENDSTATUS = @SENDSTATUS ORDER BY EMAILALERTID
 END
 GO
-
 CREATE PROCEDURE UPDATE_EMAILALERTQUEUE @NEWSENDSTATUS VARCHAR(20), @SRNO INT, @ERRMSG NVARCHAR(MAX)
 AS
 BEGIN
@@ -2082,7 +1978,6 @@ BEGIN
     UPDATE EMAILALERTQUEUE SET SENDSTATUS = @NEWSENDSTATUS, ERRMSG = @ERRMSG, SRDATETIME = GETDATE() WHERE EMAILALERTID = @SRNO
 END
 GO
-
 CREATE PROCEDURE GET_EMAILQUEUEIMMEDIATE @SENDSTATUS VARCHAR(20)
 AS
 BEGIN
@@ -2090,7 +1985,6 @@ BEGIN
     SELECT ID, EMAILFROM, EMAILTO, EMAILSUBJECT, EMAILBODY FROM EMAILQUEUEIMMEDIATE WHERE SENDSTATUS = @SENDSTATUS ORDER BY ID
 END
 GO
-
 CREATE PROCEDURE UPDATEEMAILQUEUEIMMEDIATE @NEWSENDSTATUS VARCHAR(20), @SRNO INT, @ERRMSG NVARCHAR(MAX)
 AS
 BEGIN
@@ -2098,7 +1992,6 @@ BEGIN
     UPDATE EMAILQUEUEIMMEDIATE SET SENDSTATUS = @NEWSENDSTATUS, ERRMSG = @ERRMSG WHERE ID = @SRNO
 END
 GO
-
 -- ==== 047 EmailCaptureService ====
 
 -- A capture job as six tables: 0 the job, 1 its rules by priority, 2 their conditions, 3 their filings,
@@ -2121,7 +2014,6 @@ BEGIN
         INNER JOIN EMAILCAPTURERULEFILLING F ON F.RULEFILLINGID = P.RULEFILLINGID WHERE F.EMAILCAPTUREID = @CAPTUREID
 END
 GO
-
 -- Stores a new document in folder @FID (the last id of its path) with its content, profile and index values
 -- (@PROPERTYIDS ended and separated by commas, @PROPERTYVALS by ♠, item N of each belonging together);
 -- @FILEID returns its id.
@@ -2158,7 +2050,6 @@ BEGIN
     END
 END
 GO
-
 -- ==== clsFileStream (004; 005, 022, 025, 038) and the downloads of 002, 009, 040, 042, 052 ====
 
 -- A document's content (INIT as for DBO.GET_FILESIZE): INIT + 6 the whole of it, else LENGTHOFDATA bytes from
@@ -2177,7 +2068,6 @@ BEGIN
         SELECT SUBSTRING(DOCUMENT, @FILEOFFSET, @LENGTHOFDATA) FROM CONTAINER WHERE FILEID = @FID AND @INIT = '0'
 END
 GO
-
 -- ==== 040 dvExport (the data export jobs of 014's Export tab) ====
 
 -- INTID 2: the export job JOBID.
@@ -2189,7 +2079,6 @@ BEGIN
     FROM EXP_DATAEXPORTJOBS WHERE @INTID = 2 AND JOBID = @JOBID
 END
 GO
-
 -- The files created or changed after STARTDATE (not deleted when STATE is 'N'), with their id and name paths.
 CREATE PROCEDURE EXP_GETFILES @STARTDATE DATETIME, @STATE CHAR(1)
 AS
@@ -2202,14 +2091,12 @@ BEGIN
     WHERE P IS NOT NULL
 END
 GO
-
 CREATE PROCEDURE EXP_UPDATEMODTIME @JOBID INT, @LASTMODTIME DATETIME
 AS
 BEGIN
     UPDATE EXP_DATAEXPORTJOBS SET LASTFILEMODTIME = @LASTMODTIME WHERE JOBID = @JOBID
 END
 GO
-
 -- ==== 052 dvAutoEml (one run of an automatic e-mail job) ====
 
 -- The files (MODE 0), folders (1) or both (2) of profile PROFILEID whose date index PROPERTYID falls in the slot of
@@ -2243,7 +2130,6 @@ BEGIN
             OR @ISORISNOT = 1 AND NOT EXISTS (SELECT 1 FROM FILEPROPERTIES X WHERE X.FILEID = D.FILEID AND X.PROPERTYID = @ADDITIONALEXTRAPROPERTYID AND X.PROPERTYVALUE = @ADDITIONALEXTRAVALUE UNION ALL SELECT 1 FROM FOLDERPROPERTIES Y WHERE Y.FOLDERID = D.FILEID AND Y.PROPERTYID = @ADDITIONALEXTRAPROPERTYID AND Y.PROPERTYVALUE = @ADDITIONALEXTRAVALUE))
 END
 GO
-
 -- GETFOLDERLIST for the slot of a missed run on DATE.
 CREATE PROCEDURE GETMISSEDFOLDERLIST @MODE INT, @EXACTORUPTO BIT, @ADDITIONALCRITERIA BIT = 0, @ADDITIONALPROPERTYID VARCHAR(6) = '',
     @ISORISNOT BIT = 0, @ADDITIONALVALUE NVARCHAR(256) = '', @PROFILEID VARCHAR(6), @PROPERTYID VARCHAR(6), @DAYFORMAT INT,
@@ -2256,7 +2142,6 @@ BEGIN
         @PROFILEID = @PROFILEID, @PROPERTYID = @PROPERTYID, @DAYFORMAT = @DAYFORMAT, @INTERVAL = @INTERVAL, @DATE = @DATE
 END
 GO
-
 -- One mail a job run sent (or failed to send); SENTDATE comes as 'MM-dd-yyyy HH:mm:ss'.
 CREATE PROCEDURE UPDATEEMAILLOG @JOBID INT, @STATUS BIT, @SENTDATE NVARCHAR(30), @JOBNAME NVARCHAR(50), @FROMNAME NVARCHAR(255),
     @FROMEMAIL NVARCHAR(255), @TOEMAIL NVARCHAR(MAX), @CC NVARCHAR(MAX), @BCC NVARCHAR(MAX), @SUBJECT NVARCHAR(MAX),
@@ -2270,7 +2155,6 @@ BEGIN
         @EMAILBODY, @ATTACHMENTID, @ATTACHMENTNAME, @ERRORMESSAGE)
 END
 GO
-
 -- ==== 046 WFEmailService (background jobs) ====
 
 -- Saves a watch folder of the Watch Folders tab (a new one when @WFID is NULL) with its index values
@@ -2349,7 +2233,6 @@ BEGIN
     END
 END
 GO
-
 -- The automatic transition of a workflow step on which no action was taken: the workflow is cancelled (@MODE 1),
 -- completed (a transition that completes it or leads nowhere) or moved to the step the transition leads to, due
 -- DUEBY days later; the action is recorded as the system's.
@@ -2382,7 +2265,6 @@ BEGIN
     END
 END
 GO
-
 -- ==== 002 EmailAlertService: task and record reminders ====
 -- The user's tasks and the tasks he assigned whose reminder is not yet mailed (REMINDERDATE as yyyy-mm-dd, the
 -- service joins it with REMINDERTIME).
@@ -2397,7 +2279,6 @@ BEGIN
     FROM TASKROUTING WHERE OWNERID = @USERID AND EMAILALERTFLG = 0 AND REMINDERDATE IS NOT NULL
 END
 GO
-
 -- The records checked out to the user (or CO user) with a mail reminder, still out and not yet reminded (the set the
 -- service then marks reminded), the soonest due first.
 CREATE PROCEDURE RTNGETEMAILREMINDER @USERID VARCHAR(10)
@@ -2412,7 +2293,6 @@ BEGIN
     ORDER BY R.RECORDDUEDATE
 END
 GO
-
 -- ==== Folders made on the way (046's watch folders, 047's dynamic folders, 014's e-forms; 009, 013, 023) ====
 -- Makes each missing folder of @FOLDERPATH ('A\B\C', names) under folder @FOLDERID (its id, with or without a trailing
 -- '\'), with the parent's security and audit ids, the user as owner and the profile; the index values go to the last
@@ -2477,7 +2357,6 @@ BEGIN
     SET @FOLDERIDPATH = @CUR
 END
 GO
-
 -- The sections of a cabinet (009's import dialog).
 CREATE PROCEDURE GETSECTIONS @FOLDERID VARCHAR(10)
 AS
@@ -2486,7 +2365,6 @@ BEGIN
     SELECT SECTIONID, SECTIONNAME, DEFAULTSECTION FROM SECTION WHERE FOLDERID = @FOLDERID ORDER BY ORDERID
 END
 GO
-
 -- Check-out of a document for a user (INIT 1), or its release by that user (INIT 0): 009's IPC (ADCO, ADUC) and the web
 -- client's editor.
 CREATE PROCEDURE CHECKOUT_FILEFOLDER @INIT INT = 1, @FFID VARCHAR(10), @USERID CHAR(6)
@@ -2499,7 +2377,6 @@ BEGIN
         UPDATE CONTAINER SET CHECKOUTFLG = 0, CHECKOUTBY = NULL WHERE FILEID = @FFID AND CHECKOUTBY = @USERID
 END
 GO
-
 -- Check-in of a checked-out document: the content so far is kept as a version (FILEVERSION, id = file id and the
 -- five-digit version number), the new content becomes the document's, the version count goes up; with CHECKOUTFLG 1
 -- the user keeps it checked out. 009's IPC (ADCI) and the web client.
@@ -2554,7 +2431,6 @@ BEGIN
     ORDER BY F.FOLDERNAME
 END
 GO
-
 -- 023 EvlaVia's REST API (Melranex.2/3/4.svc.cs): file lists with the columns its file details read. FLAG: 1 the
 -- file FILEID, then a 2nd result set of its index values (PROPERTYNAME, PROPERTYVALUE); 2 files whose name contains
 -- FILENAME; 17 files with flag FILEFLAG (name); 22/23/24 files modified/created/accessed in the last DAYS days (by
@@ -2594,7 +2470,6 @@ BEGIN
         WHERE V.FILEID = @FILEID
 END
 GO
-
 -- 023 EvlaVia (ClsGrid): keeps a user's width of a grid column for a client (LOGINFROM).
 CREATE PROCEDURE SETCOLUMNWIDTH @PROPID VARCHAR(50), @COLWID INT, @USERID CHAR(6), @LOGINFROM CHAR(1)
 AS
@@ -2603,5 +2478,359 @@ BEGIN
     UPDATE COLUMNWIDTH SET COLWIDTH = @COLWID WHERE PROPERTYID = @PROPID AND USERID = @USERID AND LOGINFROM = @LOGINFROM
     IF @@ROWCOUNT = 0
         INSERT INTO COLUMNWIDTH (PROPERTYID, COLWIDTH, USERID, LOGINFROM) VALUES (@PROPID, @COLWID, @USERID, @LOGINFROM)
+END
+GO
+-- ==== 014 Server Manager: profiles and indexes ====
+
+-- The indexes of a profile from lists ended by ♠, item N of each belonging together: ids, default values,
+-- required flags (1/0) and order. Called by ADDPROFILE and UPDATEPROFILE.
+CREATE PROCEDURE PROFILE_SETPROPERTIES @PFID VARCHAR(6), @PRID NVARCHAR(MAX), @PRVAL NVARCHAR(MAX), @PRREQ NVARCHAR(MAX),
+    @PRSEQ NVARCHAR(MAX)
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @P1 INT, @P2 INT, @P3 INT, @P4 INT
+    DELETE FROM PROFILEPROPERTIES WHERE PROFILEID = @PFID
+    WHILE ISNULL(@PRID, '') <> '' AND CHARINDEX(N'♠', @PRID) > 0
+    BEGIN
+        SET @P1 = CHARINDEX(N'♠', @PRID)
+        SET @P2 = CHARINDEX(N'♠', @PRVAL)
+        SET @P3 = CHARINDEX(N'♠', @PRREQ)
+        SET @P4 = CHARINDEX(N'♠', @PRSEQ)
+        INSERT INTO PROFILEPROPERTIES (PROFILEID, PROPERTYID, ORDERNO, REQUIREDFIELD, DEFAULTVALUE, SEQUENCE)
+        VALUES (@PFID, SUBSTRING(@PRID, 1, @P1 - 1), CONVERT(INT, SUBSTRING(@PRSEQ, 1, @P4 - 1)),
+            CONVERT(BIT, SUBSTRING(@PRREQ, 1, @P3 - 1)), NULLIF(SUBSTRING(@PRVAL, 1, @P2 - 1), ''), CONVERT(INT, SUBSTRING(@PRSEQ, 1, @P4 - 1)))
+        SET @PRID = SUBSTRING(@PRID, @P1 + 1, LEN(@PRID))
+        SET @PRVAL = SUBSTRING(@PRVAL, @P2 + 1, LEN(@PRVAL) + 1)
+        SET @PRREQ = SUBSTRING(@PRREQ, @P3 + 1, LEN(@PRREQ))
+        SET @PRSEQ = SUBSTRING(@PRSEQ, @P4 + 1, LEN(@PRSEQ))
+    END
+END
+GO
+-- The dependent and dynamic index rules of a profile (EXT_PROFILE_DETAIL), from lists ended by ♠ as
+-- frmAddProfile sends them; the rules not listed again are dropped.
+CREATE PROCEDURE PROFILE_SETEXTERNAL @PFID VARCHAR(6), @EXPROID NVARCHAR(MAX), @EXDEPENDENTON NVARCHAR(MAX),
+    @EXQUERY NVARCHAR(MAX), @EXLOOKUP NVARCHAR(MAX), @DSNNAME NVARCHAR(MAX), @INDEXRELATION NVARCHAR(MAX)
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @P1 INT, @P2 INT, @P3 INT, @P4 INT, @P5 INT, @P6 INT, @ID INT
+    DELETE FROM EXT_PROFILE_DETAIL WHERE PROFILEID = @PFID
+    WHILE ISNULL(@EXPROID, '') <> '' AND CHARINDEX(N'♠', @EXPROID) > 0
+    BEGIN
+        SET @P1 = CHARINDEX(N'♠', @EXPROID)
+        SET @P2 = CHARINDEX(N'♠', @EXDEPENDENTON)
+        SET @P3 = CHARINDEX(N'♠', @EXQUERY)
+        SET @P4 = CHARINDEX(N'♠', @EXLOOKUP)
+        SET @P5 = CHARINDEX(N'♠', @DSNNAME)
+        SET @P6 = CHARINDEX(N'♠', @INDEXRELATION)
+        SELECT @ID = ISNULL(MAX(ID), 0) + 1 FROM EXT_PROFILE_DETAIL
+        INSERT INTO EXT_PROFILE_DETAIL (ID, PROFILEID, PROPERTYIDS, DEPENDENTON, QUERY, LOOKUP, DSNNAME, INDEXRELATION)
+        VALUES (@ID, @PFID, SUBSTRING(@EXPROID, 1, @P1 - 1), SUBSTRING(@EXDEPENDENTON, 1, @P2 - 1), SUBSTRING(@EXQUERY, 1, @P3 - 1),
+            SUBSTRING(@EXLOOKUP, 1, @P4 - 1), SUBSTRING(@DSNNAME, 1, @P5 - 1), SUBSTRING(@INDEXRELATION, 1, @P6 - 1))
+        SET @EXPROID = SUBSTRING(@EXPROID, @P1 + 1, LEN(@EXPROID))
+        SET @EXDEPENDENTON = SUBSTRING(@EXDEPENDENTON, @P2 + 1, LEN(@EXDEPENDENTON) + 1)
+        SET @EXQUERY = SUBSTRING(@EXQUERY, @P3 + 1, LEN(@EXQUERY) + 1)
+        SET @EXLOOKUP = SUBSTRING(@EXLOOKUP, @P4 + 1, LEN(@EXLOOKUP) + 1)
+        SET @DSNNAME = SUBSTRING(@DSNNAME, @P5 + 1, LEN(@DSNNAME) + 1)
+        SET @INDEXRELATION = SUBSTRING(@INDEXRELATION, @P6 + 1, LEN(@INDEXRELATION) + 1)
+    END
+END
+GO
+-- The file-name mapping of a profile (PROFILEPROPMAPPING): the rows listed (an empty MAPID makes a new row) and the
+-- removal of those in MAPIDREMOVE, lists ended by ♠.
+CREATE PROCEDURE ADDUPDATEPROFILEPROPMAP @PROFILEID VARCHAR(6), @MAPPEDTO NVARCHAR(MAX) = NULL, @FORMAT NVARCHAR(MAX) = NULL,
+    @FORMATNAME NVARCHAR(MAX) = NULL, @MAPID NVARCHAR(MAX) = NULL, @LOCKED NVARCHAR(MAX) = NULL, @MAPIDREMOVE NVARCHAR(MAX) = NULL
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @P1 INT, @P2 INT, @P3 INT, @P4 INT, @P5 INT, @ID INT
+    WHILE ISNULL(@MAPIDREMOVE, '') <> '' AND CHARINDEX(N'♠', @MAPIDREMOVE) > 0
+    BEGIN
+        SET @P1 = CHARINDEX(N'♠', @MAPIDREMOVE)
+        DELETE FROM PROFILEPROPMAPPING WHERE PROFILEID = @PROFILEID AND CAST(MAPID AS NVARCHAR(20)) = SUBSTRING(@MAPIDREMOVE, 1, @P1 - 1)
+        SET @MAPIDREMOVE = SUBSTRING(@MAPIDREMOVE, @P1 + 1, LEN(@MAPIDREMOVE))
+    END
+    WHILE ISNULL(@MAPPEDTO, '') <> '' AND CHARINDEX(N'♠', @MAPPEDTO) > 0
+    BEGIN
+        SET @P1 = CHARINDEX(N'♠', @MAPPEDTO)
+        SET @P2 = CHARINDEX(N'♠', @FORMAT)
+        SET @P3 = CHARINDEX(N'♠', @FORMATNAME)
+        SET @P4 = CHARINDEX(N'♠', @MAPID)
+        SET @P5 = CHARINDEX(N'♠', @LOCKED)
+        IF @P4 > 1
+        BEGIN
+            SET @ID = CONVERT(INT, SUBSTRING(@MAPID, 1, @P4 - 1))
+            DELETE FROM PROFILEPROPMAPPING WHERE MAPID = @ID
+        END
+        ELSE
+            SELECT @ID = ISNULL(MAX(MAPID), 0) + 1 FROM PROFILEPROPMAPPING
+        INSERT INTO PROFILEPROPMAPPING (MAPID, PROFILEID, MAPPEDTO, FORMAT, FORMATNAME, LOCKED)
+        VALUES (@ID, @PROFILEID, SUBSTRING(@MAPPEDTO, 1, @P1 - 1), SUBSTRING(@FORMAT, 1, @P2 - 1), SUBSTRING(@FORMATNAME, 1, @P3 - 1),
+            CONVERT(BIT, SUBSTRING(@LOCKED, 1, @P5 - 1)))
+        SET @MAPPEDTO = SUBSTRING(@MAPPEDTO, @P1 + 1, LEN(@MAPPEDTO))
+        SET @FORMAT = SUBSTRING(@FORMAT, @P2 + 1, LEN(@FORMAT) + 1)
+        SET @FORMATNAME = SUBSTRING(@FORMATNAME, @P3 + 1, LEN(@FORMATNAME) + 1)
+        SET @MAPID = SUBSTRING(@MAPID, @P4 + 1, LEN(@MAPID) + 1)
+        SET @LOCKED = SUBSTRING(@LOCKED, @P5 + 1, LEN(@LOCKED))
+    END
+END
+GO
+-- A new profile (PFID -1 gives it the next PF id) with its indexes, index rules and file-name mapping, as
+-- frmAddProfile's Save_Data sends them (lists ended by ♠).
+CREATE PROCEDURE ADDPROFILE @PFID VARCHAR(6), @PFNAME NVARCHAR(255), @PFDESC NVARCHAR(MAX), @PRID NVARCHAR(MAX),
+    @PRVAL NVARCHAR(MAX), @PRREQ NVARCHAR(MAX), @PRSEQ NVARCHAR(MAX), @ISEXTERNAL NVARCHAR(MAX) = NULL,
+    @EXPROID NVARCHAR(MAX) = NULL, @EXDEPENDENTON NVARCHAR(MAX) = NULL, @EXQUERY NVARCHAR(MAX) = NULL,
+    @EXLOOKUP NVARCHAR(MAX) = NULL, @DSNNAME NVARCHAR(MAX) = NULL, @COLNAME NVARCHAR(MAX) = NULL,
+    @MAPPEDTO NVARCHAR(MAX) = NULL, @FORMAT NVARCHAR(MAX) = NULL, @FORMATNAME NVARCHAR(MAX) = NULL,
+    @MAPID NVARCHAR(MAX) = NULL, @LOCKED NVARCHAR(MAX) = NULL, @MAPIDREMOVE NVARCHAR(MAX) = NULL,
+    @ISLIVEPROF BIT = 0, @INDEXRELATION NVARCHAR(MAX) = NULL
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @I INT
+    SELECT @I = ISNULL(MAX(CAST(SUBSTRING(PROFILEID, 3, 4) AS INT)), 0) + 1 FROM PROFILE
+    SET @PFID = 'PF' + RIGHT('0000' + CAST(@I AS VARCHAR(4)), 4)
+    INSERT INTO PROFILE (PROFILEID, PROFILENAME, PROFILEDESC, ISLIVE, ISEXTERNAL)
+    VALUES (@PFID, @PFNAME, @PFDESC, ISNULL(@ISLIVEPROF, 0), CASE WHEN ISNULL(@EXPROID, '') = '' THEN 0 ELSE 1 END)
+    EXEC PROFILE_SETPROPERTIES @PFID, @PRID, @PRVAL, @PRREQ, @PRSEQ
+    IF ISNULL(@EXPROID, '') <> ''
+        EXEC PROFILE_SETEXTERNAL @PFID, @EXPROID, @EXDEPENDENTON, @EXQUERY, @EXLOOKUP, @DSNNAME, @INDEXRELATION
+    EXEC ADDUPDATEPROFILEPROPMAP @PFID, @MAPPEDTO, @FORMAT, @FORMATNAME, @MAPID, @LOCKED, @MAPIDREMOVE
+END
+GO
+-- An existing profile: name, description, its indexes as now listed (PRNID ... in order), its index rules.
+CREATE PROCEDURE UPDATEPROFILE @PFID VARCHAR(6), @PFNAME NVARCHAR(255), @PFDESC NVARCHAR(MAX), @PRNID NVARCHAR(MAX),
+    @PRNVAL NVARCHAR(MAX), @PRNREQ NVARCHAR(MAX), @PRNSEQ NVARCHAR(MAX), @PRNNEW NVARCHAR(MAX) = NULL,
+    @BLNFLUP NVARCHAR(10) = NULL, @PRDID NVARCHAR(MAX) = NULL, @ISEXTERNAL NVARCHAR(MAX) = NULL,
+    @EXPROID NVARCHAR(MAX) = NULL, @EXDEPENDENTON NVARCHAR(MAX) = NULL, @EXQUERY NVARCHAR(MAX) = NULL,
+    @EXLOOKUP NVARCHAR(MAX) = NULL, @DSNNAME NVARCHAR(MAX) = NULL, @COLNAME NVARCHAR(MAX) = NULL,
+    @EXTIDS NVARCHAR(MAX) = NULL, @ISLIVEPROF BIT = 0, @INDEXRELATION NVARCHAR(MAX) = NULL
+AS
+BEGIN
+    SET NOCOUNT ON
+    UPDATE PROFILE SET PROFILENAME = @PFNAME, PROFILEDESC = @PFDESC, ISLIVE = ISNULL(@ISLIVEPROF, 0),
+        ISEXTERNAL = CASE WHEN ISNULL(@EXPROID, '') = '' THEN 0 ELSE 1 END WHERE PROFILEID = @PFID
+    EXEC PROFILE_SETPROPERTIES @PFID, @PRNID, @PRNVAL, @PRNREQ, @PRNSEQ
+    EXEC PROFILE_SETEXTERNAL @PFID, @EXPROID, @EXDEPENDENTON, @EXQUERY, @EXLOOKUP, @DSNNAME, @INDEXRELATION
+END
+GO
+-- Adds one value of a fixed-choice index each time an entry ends in the ♠-separated list.
+CREATE PROCEDURE PROPERTY_ADDVALUES @PID VARCHAR(6), @PRVAL NVARCHAR(MAX)
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @P1 INT, @N INT
+    SET @PRVAL = CASE WHEN ISNULL(@PRVAL, '') = '' THEN '' ELSE @PRVAL + N'♠' END
+    WHILE CHARINDEX(N'♠', @PRVAL) > 0
+    BEGIN
+        SET @P1 = CHARINDEX(N'♠', @PRVAL)
+        SELECT @N = ISNULL(MAX(PID), 0) + 1 FROM PROPERTYVALUE
+        INSERT INTO PROPERTYVALUE (PROPERTYID, PROPERTYVALUE, PID) VALUES (@PID, SUBSTRING(@PRVAL, 1, @P1 - 1), @N)
+        SET @PRVAL = SUBSTRING(@PRVAL, @P1 + 1, LEN(@PRVAL))
+    END
+END
+GO
+-- A new index (PID -1 gives it the next PR id): PFLG 1 typed, 0 fixed choice with its values in PRVAL, 3 automatic
+-- value with DYNAMIC_TAGS.
+CREATE PROCEDURE NEWPROPERTY @PID VARCHAR(6), @PNAME NVARCHAR(255), @PDESC NVARCHAR(MAX), @DTYPE VARCHAR(20),
+    @PFLG VARCHAR(10), @PRVAL NVARCHAR(MAX) = NULL, @MASKID VARCHAR(10) = NULL, @UNIQUEVAL BIT = 0,
+    @DYNAMIC_TAGS NVARCHAR(MAX) = NULL, @LOCKED BIT = 0, @INHRT BIT = 0, @RELATION BIT = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @I INT
+    SELECT @I = ISNULL(MAX(CAST(SUBSTRING(PROPERTYID, 3, 4) AS INT)), 0) + 1 FROM PROPERTIES
+    SET @PID = 'PR' + RIGHT('0000' + CAST(@I AS VARCHAR(4)), 4)
+    INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, PROPERTYDESC, DATATYPE, PROPERTYFLAG, MASKID, UNIQUEVAL, DYNAMIC_TAGS, LOCKED, INHERITED)
+    VALUES (@PID, @PNAME, @PDESC, @DTYPE, @PFLG, @MASKID, ISNULL(@UNIQUEVAL, 0), @DYNAMIC_TAGS, ISNULL(@LOCKED, 0), ISNULL(@INHRT, 0))
+    IF @PFLG = '0'
+        EXEC PROPERTY_ADDVALUES @PID, @PRVAL
+END
+GO
+-- An existing index: its texts and settings, the fixed-choice values added (PRNEW) and removed (PRRMV), ♠-separated.
+CREATE PROCEDURE UPDATEPROPERTY @PID VARCHAR(6), @PNAME NVARCHAR(255), @PDESC NVARCHAR(MAX), @DTYPE VARCHAR(20) = NULL,
+    @PFLG VARCHAR(10) = NULL, @PRNEW NVARCHAR(MAX) = NULL, @PRRMV NVARCHAR(MAX) = NULL, @MASKID VARCHAR(10) = NULL,
+    @UNIQUEVAL BIT = 0, @DYNAMIC_TAGS NVARCHAR(MAX) = NULL, @LOCKED BIT = 0, @INHRT BIT = 0, @RELATION BIT = 0
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @P1 INT
+    UPDATE PROPERTIES SET PROPERTYNAME = @PNAME, PROPERTYDESC = @PDESC, DATATYPE = ISNULL(@DTYPE, DATATYPE),
+        PROPERTYFLAG = ISNULL(@PFLG, PROPERTYFLAG), MASKID = @MASKID, UNIQUEVAL = ISNULL(@UNIQUEVAL, 0),
+        DYNAMIC_TAGS = @DYNAMIC_TAGS, LOCKED = ISNULL(@LOCKED, 0), INHERITED = ISNULL(@INHRT, 0) WHERE PROPERTYID = @PID
+    IF ISNULL(@PRRMV, '') <> ''
+    BEGIN
+        SET @PRRMV = @PRRMV + N'♠'
+        WHILE CHARINDEX(N'♠', @PRRMV) > 0
+        BEGIN
+            SET @P1 = CHARINDEX(N'♠', @PRRMV)
+            DELETE FROM PROPERTYVALUE WHERE PROPERTYID = @PID AND PROPERTYVALUE = SUBSTRING(@PRRMV, 1, @P1 - 1)
+            SET @PRRMV = SUBSTRING(@PRRMV, @P1 + 1, LEN(@PRRMV))
+        END
+    END
+    EXEC PROPERTY_ADDVALUES @PID, @PRNEW
+END
+GO
+-- One rule as GET_EMAILCAPTUREDETAIL gives it, for the rule copied in frmEmailCaptureRulesList.
+CREATE PROCEDURE EMAILCAPTURE_GETRULEDATA @RULEFILLINGID INT
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @ID INT
+    SELECT @ID = EMAILCAPTUREID FROM EMAILCAPTURERULE WHERE RULEFILLINGID = @RULEFILLINGID
+    SELECT RULEFILLINGID, NAME, DESCRIPTION, RULEPRIORITY, RULELASTFETCHON FROM EMAILCAPTURERULE WHERE RULEFILLINGID = @RULEFILLINGID
+    SELECT CAPTUREALL, MATCHALLRULES, RULESTATUS FROM EMAILCAPTURERULE WHERE RULEFILLINGID = @RULEFILLINGID
+    SELECT FIELD, CONDITION, FIELDVALUE FROM EMAILCAPTURECRITERIA WHERE RULEFILLINGID = @RULEFILLINGID
+    SELECT RULEFILLINGID, RULEFILLINGID EMAILFILLINGID, ATTACHMENTSAVELOCATION, EMAILBODYSAVELOCATION, ATTACHMENTTYPE,
+        ATTACHMENTCONDITION, ATTACHMENTVALUE, EMAILFILENAME, ATTACHMENTFILENAME, EMBEDDEDATTACHMENT, EMAILPROFILEID,
+        ATTACHMENTPROFILEID FROM EMAILCAPTURERULE WHERE RULEFILLINGID = @RULEFILLINGID
+    SELECT V.EMAILFILLINGID, V.PROPERTYVALUE, PR.PROPERTYNAME, PR.DATATYPE, V.PROPERTYID FROM EMAILCAPTUREPROPERTY V
+        JOIN PROPERTIES PR ON PR.PROPERTYID = V.PROPERTYID WHERE V.EMAILFILLINGID = @RULEFILLINGID AND V.KIND = 'A'
+    SELECT V.EMAILFILLINGID, V.PROPERTYVALUE, PR.PROPERTYNAME, PR.DATATYPE, V.PROPERTYID FROM EMAILCAPTUREPROPERTY V
+        JOIN PROPERTIES PR ON PR.PROPERTYID = V.PROPERTYID WHERE V.EMAILFILLINGID = @RULEFILLINGID AND V.KIND = 'E'
+END
+GO
+-- The index values of one rule's attachments or mails: ids each ended by a comma, values each ended by ♠.
+CREATE PROCEDURE EMAILCAPTURE_SETPROPERTIES @ID INT, @KIND CHAR(1), @IDS NVARCHAR(MAX), @VALS NVARCHAR(MAX)
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @P1 INT, @P2 INT
+    WHILE ISNULL(@IDS, '') <> '' AND CHARINDEX(',', @IDS) > 0
+    BEGIN
+        SET @P1 = CHARINDEX(',', @IDS)
+        SET @P2 = CHARINDEX(N'♠', @VALS)
+        IF @P1 > 1
+            INSERT INTO EMAILCAPTUREPROPERTY (EMAILFILLINGID, KIND, PROPERTYID, PROPERTYVALUE)
+            VALUES (@ID, @KIND, SUBSTRING(@IDS, 1, @P1 - 1), CASE WHEN @P2 > 0 THEN SUBSTRING(@VALS, 1, @P2 - 1) ELSE @VALS END)
+        SET @IDS = SUBSTRING(@IDS, @P1 + 1, LEN(@IDS))
+        SET @VALS = CASE WHEN @P2 > 0 THEN SUBSTRING(@VALS, @P2 + 1, LEN(@VALS) + 1) ELSE '' END
+    END
+END
+GO
+-- One rule's criteria: names, conditions and values, each ended by ♠.
+CREATE PROCEDURE EMAILCAPTURE_SETCRITERIA @ID INT, @FIELD NVARCHAR(MAX), @CONDITION NVARCHAR(MAX), @FIELDVALUE NVARCHAR(MAX)
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @P1 INT, @P2 INT, @P3 INT
+    WHILE ISNULL(@FIELD, '') <> '' AND CHARINDEX(N'♠', @FIELD) > 0
+    BEGIN
+        SET @P1 = CHARINDEX(N'♠', @FIELD)
+        SET @P2 = CHARINDEX(N'♠', @CONDITION)
+        SET @P3 = CHARINDEX(N'♠', @FIELDVALUE)
+        INSERT INTO EMAILCAPTURECRITERIA (RULEFILLINGID, FIELD, CONDITION, FIELDVALUE)
+        VALUES (@ID, SUBSTRING(@FIELD, 1, @P1 - 1), SUBSTRING(@CONDITION, 1, @P2 - 1), SUBSTRING(@FIELDVALUE, 1, @P3 - 1))
+        SET @FIELD = SUBSTRING(@FIELD, @P1 + 1, LEN(@FIELD))
+        SET @CONDITION = SUBSTRING(@CONDITION, @P2 + 1, LEN(@CONDITION) + 1)
+        SET @FIELDVALUE = SUBSTRING(@FIELDVALUE, @P3 + 1, LEN(@FIELDVALUE) + 1)
+    END
+END
+GO
+-- INTID 1 adds a job (EMAILCAPTUREID NULL), 2 updates EMAILCAPTUREID, 3 deletes it. The rules come as lists, item N of
+-- each belonging to rule N: RULECAPTUREIDLIST (ids ended by commas, 0 for a new rule), names and the other single
+-- values ended by ♠ (the locations and EMBEDDEDATTACHMENT by commas), the criteria as one ♠-list per rule ended by
+-- ♣, the index ids as one comma list per rule ended by ♠ and their values as one ♠-list per rule ended by a comma.
+CREATE PROCEDURE UPDATE_EMAILCAPTURE @INTID INT, @EMAILCAPTUREID INT = NULL, @CAPTURENAME NVARCHAR(255) = NULL,
+    @ISENABLE BIT = 1, @DESC NVARCHAR(MAX) = NULL, @PORTNUMBER INT = NULL, @PROTOCOLTYPE NVARCHAR(20) = NULL,
+    @SERVERNAME NVARCHAR(255) = NULL, @USERNAME NVARCHAR(255) = NULL, @USERPASSWORD NVARCHAR(MAX) = NULL, @SSL BIT = 0,
+    @MAILSERVERTYPE NVARCHAR(50) = NULL, @OAUTH2DATA NVARCHAR(MAX) = NULL, @OAUTH2CONNECTED BIT = 0,
+    @OUTBOXFOLDER NVARCHAR(255) = NULL, @MAILDELETEFROMSERVER BIT = 0, @EMAILINTERVALTIME INT = 5,
+    @RULECAPTURELIST INT = 0, @RULECAPTUREIDLIST NVARCHAR(MAX) = NULL, @RULENAME NVARCHAR(MAX) = NULL,
+    @RULEDESC NVARCHAR(MAX) = NULL, @RULEPRIORITY NVARCHAR(MAX) = NULL, @RULELASTFETCHON NVARCHAR(MAX) = NULL,
+    @CAPTUREALL NVARCHAR(MAX) = NULL, @MATCHALLRULES NVARCHAR(MAX) = NULL, @RULESTATUS NVARCHAR(MAX) = NULL,
+    @FIELD NVARCHAR(MAX) = NULL, @CONDITION NVARCHAR(MAX) = NULL, @FIELDVALUE NVARCHAR(MAX) = NULL,
+    @ATTACHMENTLOCATION NVARCHAR(MAX) = NULL, @EMAILBODYLOCATION NVARCHAR(MAX) = NULL, @ATTACHMENTTYPE NVARCHAR(MAX) = NULL,
+    @ATTACHMENTCONDITION NVARCHAR(MAX) = NULL, @ATTACHMENTVALUE NVARCHAR(MAX) = NULL, @EMAILFILENAME NVARCHAR(MAX) = NULL,
+    @ATTACHMENTFILENAME NVARCHAR(MAX) = NULL, @EMBEDDEDATTACHMENT NVARCHAR(MAX) = NULL,
+    @ATTACHMENTPROFILEID NVARCHAR(MAX) = NULL, @EMAILPROFILEID NVARCHAR(MAX) = NULL,
+    @ATTACHMENTPROPERTYIDS NVARCHAR(MAX) = NULL, @ATTACHMENTPROPERTYVALUES NVARCHAR(MAX) = NULL,
+    @EMAILPROPERTYIDS NVARCHAR(MAX) = NULL, @EMAILPROPERTYVALUES NVARCHAR(MAX) = NULL
+AS
+BEGIN
+    SET NOCOUNT ON
+    DECLARE @N INT, @RID INT, @S NVARCHAR(MAX), @F NVARCHAR(MAX), @C NVARCHAR(MAX), @V NVARCHAR(MAX)
+    IF @INTID = 1
+    BEGIN
+        INSERT INTO EMAILCAPTURE (CAPTURENAME) VALUES (@CAPTURENAME)
+        SET @EMAILCAPTUREID = SCOPE_IDENTITY()
+    END
+    DELETE FROM EMAILCAPTUREPROPERTY WHERE EMAILFILLINGID IN (SELECT RULEFILLINGID FROM EMAILCAPTURERULE WHERE EMAILCAPTUREID = @EMAILCAPTUREID)
+    DELETE FROM EMAILCAPTURECRITERIA WHERE RULEFILLINGID IN (SELECT RULEFILLINGID FROM EMAILCAPTURERULE WHERE EMAILCAPTUREID = @EMAILCAPTUREID)
+    DELETE FROM EMAILCAPTURERULE WHERE EMAILCAPTUREID = @EMAILCAPTUREID
+    IF @INTID = 3
+    BEGIN
+        DELETE FROM EMAILCAPTURE WHERE EMAILCAPTUREID = @EMAILCAPTUREID
+        RETURN
+    END
+    UPDATE EMAILCAPTURE SET CAPTURENAME = @CAPTURENAME, DESCRIPTION = @DESC, ISENABLE = ISNULL(@ISENABLE, 1),
+        MAILSERVERTYPE = @MAILSERVERTYPE, SERVERNAME = @SERVERNAME, PORTNUMBER = @PORTNUMBER, PROTOCOLTYPE = @PROTOCOLTYPE,
+        SSL = ISNULL(@SSL, 0), USERNAME = @USERNAME, USERPASSWORD = ISNULL(@USERPASSWORD, USERPASSWORD), OUTBOXFOLDER = @OUTBOXFOLDER,
+        MAILDELETEFROMSERVER = ISNULL(@MAILDELETEFROMSERVER, 0), EMAILINTERVALTIME = ISNULL(@EMAILINTERVALTIME, 5),
+        OAUTH2DATA = @OAUTH2DATA, OAUTH2CONNECTED = ISNULL(@OAUTH2CONNECTED, 0)
+    WHERE EMAILCAPTUREID = @EMAILCAPTUREID
+    SET @N = 0
+    WHILE ISNULL(@RULENAME, '') <> '' AND CHARINDEX(N'♠', @RULENAME) > 0
+    BEGIN
+        SET @RID = CONVERT(INT, SUBSTRING(@RULECAPTUREIDLIST, 1, CHARINDEX(',', @RULECAPTUREIDLIST) - 1))
+        IF @RID = 0 SELECT @RID = ISNULL(MAX(RULEFILLINGID), 0) + 1 FROM EMAILCAPTURERULE
+        INSERT INTO EMAILCAPTURERULE (RULEFILLINGID, EMAILCAPTUREID, NAME, DESCRIPTION, RULEPRIORITY, RULELASTFETCHON, CAPTUREALL,
+            MATCHALLRULES, RULESTATUS, ATTACHMENTSAVELOCATION, EMAILBODYSAVELOCATION, ATTACHMENTTYPE, ATTACHMENTCONDITION,
+            ATTACHMENTVALUE, EMAILFILENAME, ATTACHMENTFILENAME, EMBEDDEDATTACHMENT, EMAILPROFILEID, ATTACHMENTPROFILEID)
+        VALUES (@RID, @EMAILCAPTUREID, SUBSTRING(@RULENAME, 1, CHARINDEX(N'♠', @RULENAME) - 1),
+            SUBSTRING(@RULEDESC, 1, CHARINDEX(N'♠', @RULEDESC) - 1),
+            CONVERT(INT, SUBSTRING(@RULEPRIORITY, 1, CHARINDEX(N'♠', @RULEPRIORITY) - 1)),
+            NULLIF(SUBSTRING(@RULELASTFETCHON, 1, CHARINDEX(N'♠', @RULELASTFETCHON) - 1), ''),
+            CONVERT(BIT, SUBSTRING(@CAPTUREALL, 1, CHARINDEX(N'♠', @CAPTUREALL) - 1)),
+            CONVERT(BIT, SUBSTRING(@MATCHALLRULES, 1, CHARINDEX(N'♠', @MATCHALLRULES) - 1)),
+            CASE WHEN UPPER(SUBSTRING(@RULESTATUS, 1, CHARINDEX(N'♠', @RULESTATUS) - 1)) IN ('TRUE', '1') THEN 1 ELSE 0 END,
+            SUBSTRING(@ATTACHMENTLOCATION, 1, CHARINDEX(',', @ATTACHMENTLOCATION) - 1),
+            SUBSTRING(@EMAILBODYLOCATION, 1, CHARINDEX(',', @EMAILBODYLOCATION) - 1),
+            SUBSTRING(@ATTACHMENTTYPE, 1, CHARINDEX(N'♠', @ATTACHMENTTYPE) - 1),
+            SUBSTRING(@ATTACHMENTCONDITION, 1, CHARINDEX(N'♠', @ATTACHMENTCONDITION) - 1),
+            SUBSTRING(@ATTACHMENTVALUE, 1, CHARINDEX(N'♠', @ATTACHMENTVALUE) - 1),
+            SUBSTRING(@EMAILFILENAME, 1, CHARINDEX(N'♠', @EMAILFILENAME) - 1),
+            SUBSTRING(@ATTACHMENTFILENAME, 1, CHARINDEX(N'♠', @ATTACHMENTFILENAME) - 1),
+            SUBSTRING(@EMBEDDEDATTACHMENT, 1, CHARINDEX(',', @EMBEDDEDATTACHMENT) - 1),
+            NULLIF(SUBSTRING(@EMAILPROFILEID, 1, CHARINDEX(N'♠', @EMAILPROFILEID) - 1), ''),
+            NULLIF(SUBSTRING(@ATTACHMENTPROFILEID, 1, CHARINDEX(N'♠', @ATTACHMENTPROFILEID) - 1), ''))
+        SET @F = SUBSTRING(@FIELD, 1, CHARINDEX(N'♣', @FIELD) - 1)
+        SET @C = SUBSTRING(@CONDITION, 1, CHARINDEX(N'♣', @CONDITION) - 1)
+        SET @V = SUBSTRING(@FIELDVALUE, 1, CHARINDEX(N'♣', @FIELDVALUE) - 1)
+        EXEC EMAILCAPTURE_SETCRITERIA @RID, @F, @C, @V
+        SET @S = SUBSTRING(@ATTACHMENTPROPERTYIDS, 1, CHARINDEX(N'♠', @ATTACHMENTPROPERTYIDS) - 1)
+        SET @V = SUBSTRING(@ATTACHMENTPROPERTYVALUES, 1, CHARINDEX(',', @ATTACHMENTPROPERTYVALUES) - 1)
+        EXEC EMAILCAPTURE_SETPROPERTIES @RID, 'A', @S, @V
+        SET @S = SUBSTRING(@EMAILPROPERTYIDS, 1, CHARINDEX(N'♠', @EMAILPROPERTYIDS) - 1)
+        SET @V = SUBSTRING(@EMAILPROPERTYVALUES, 1, CHARINDEX(',', @EMAILPROPERTYVALUES) - 1)
+        EXEC EMAILCAPTURE_SETPROPERTIES @RID, 'E', @S, @V
+        SET @RULECAPTUREIDLIST = SUBSTRING(@RULECAPTUREIDLIST, CHARINDEX(',', @RULECAPTUREIDLIST) + 1, LEN(@RULECAPTUREIDLIST))
+        SET @RULENAME = SUBSTRING(@RULENAME, CHARINDEX(N'♠', @RULENAME) + 1, LEN(@RULENAME))
+        SET @RULEDESC = SUBSTRING(@RULEDESC, CHARINDEX(N'♠', @RULEDESC) + 1, LEN(@RULEDESC) + 1)
+        SET @RULEPRIORITY = SUBSTRING(@RULEPRIORITY, CHARINDEX(N'♠', @RULEPRIORITY) + 1, LEN(@RULEPRIORITY))
+        SET @RULELASTFETCHON = SUBSTRING(@RULELASTFETCHON, CHARINDEX(N'♠', @RULELASTFETCHON) + 1, LEN(@RULELASTFETCHON) + 1)
+        SET @CAPTUREALL = SUBSTRING(@CAPTUREALL, CHARINDEX(N'♠', @CAPTUREALL) + 1, LEN(@CAPTUREALL))
+        SET @MATCHALLRULES = SUBSTRING(@MATCHALLRULES, CHARINDEX(N'♠', @MATCHALLRULES) + 1, LEN(@MATCHALLRULES))
+        SET @RULESTATUS = SUBSTRING(@RULESTATUS, CHARINDEX(N'♠', @RULESTATUS) + 1, LEN(@RULESTATUS))
+        SET @FIELD = SUBSTRING(@FIELD, CHARINDEX(N'♣', @FIELD) + 1, LEN(@FIELD) + 1)
+        SET @CONDITION = SUBSTRING(@CONDITION, CHARINDEX(N'♣', @CONDITION) + 1, LEN(@CONDITION) + 1)
+        SET @FIELDVALUE = SUBSTRING(@FIELDVALUE, CHARINDEX(N'♣', @FIELDVALUE) + 1, LEN(@FIELDVALUE) + 1)
+        SET @ATTACHMENTLOCATION = SUBSTRING(@ATTACHMENTLOCATION, CHARINDEX(',', @ATTACHMENTLOCATION) + 1, LEN(@ATTACHMENTLOCATION) + 1)
+        SET @EMAILBODYLOCATION = SUBSTRING(@EMAILBODYLOCATION, CHARINDEX(',', @EMAILBODYLOCATION) + 1, LEN(@EMAILBODYLOCATION) + 1)
+        SET @ATTACHMENTTYPE = SUBSTRING(@ATTACHMENTTYPE, CHARINDEX(N'♠', @ATTACHMENTTYPE) + 1, LEN(@ATTACHMENTTYPE) + 1)
+        SET @ATTACHMENTCONDITION = SUBSTRING(@ATTACHMENTCONDITION, CHARINDEX(N'♠', @ATTACHMENTCONDITION) + 1, LEN(@ATTACHMENTCONDITION) + 1)
+        SET @ATTACHMENTVALUE = SUBSTRING(@ATTACHMENTVALUE, CHARINDEX(N'♠', @ATTACHMENTVALUE) + 1, LEN(@ATTACHMENTVALUE) + 1)
+        SET @EMAILFILENAME = SUBSTRING(@EMAILFILENAME, CHARINDEX(N'♠', @EMAILFILENAME) + 1, LEN(@EMAILFILENAME) + 1)
+        SET @ATTACHMENTFILENAME = SUBSTRING(@ATTACHMENTFILENAME, CHARINDEX(N'♠', @ATTACHMENTFILENAME) + 1, LEN(@ATTACHMENTFILENAME) + 1)
+        SET @EMBEDDEDATTACHMENT = SUBSTRING(@EMBEDDEDATTACHMENT, CHARINDEX(',', @EMBEDDEDATTACHMENT) + 1, LEN(@EMBEDDEDATTACHMENT) + 1)
+        SET @EMAILPROFILEID = SUBSTRING(@EMAILPROFILEID, CHARINDEX(N'♠', @EMAILPROFILEID) + 1, LEN(@EMAILPROFILEID) + 1)
+        SET @ATTACHMENTPROFILEID = SUBSTRING(@ATTACHMENTPROFILEID, CHARINDEX(N'♠', @ATTACHMENTPROFILEID) + 1, LEN(@ATTACHMENTPROFILEID) + 1)
+        SET @ATTACHMENTPROPERTYIDS = SUBSTRING(@ATTACHMENTPROPERTYIDS, CHARINDEX(N'♠', @ATTACHMENTPROPERTYIDS) + 1, LEN(@ATTACHMENTPROPERTYIDS) + 1)
+        SET @ATTACHMENTPROPERTYVALUES = SUBSTRING(@ATTACHMENTPROPERTYVALUES, CHARINDEX(',', @ATTACHMENTPROPERTYVALUES) + 1, LEN(@ATTACHMENTPROPERTYVALUES) + 1)
+        SET @EMAILPROPERTYIDS = SUBSTRING(@EMAILPROPERTYIDS, CHARINDEX(N'♠', @EMAILPROPERTYIDS) + 1, LEN(@EMAILPROPERTYIDS) + 1)
+        SET @EMAILPROPERTYVALUES = SUBSTRING(@EMAILPROPERTYVALUES, CHARINDEX(',', @EMAILPROPERTYVALUES) + 1, LEN(@EMAILPROPERTYVALUES) + 1)
+        SET @N = @N + 1
+    END
 END
 GO

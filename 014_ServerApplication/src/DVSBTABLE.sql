@@ -1,7 +1,6 @@
 -- Tables of the Melranex database. Run by setup (setupStatus.vb) after DVSBDATABASE.sql.
 USE [DVSB]
 GO
-
 -- ==== Core tables that the business layer (001 JalraVex) reads ====
 
 CREATE TABLE USERMASTER (
@@ -141,10 +140,10 @@ CREATE TABLE PROFILEPROPERTIES (
 )
 GO
 CREATE TABLE PROPERTYVALUE (
+    -- 055, 056: the value's number (AddStaticValue); 014's frmAddProperties reads the columns by position
+    PID INT NULL,
     PROPERTYID VARCHAR(6) NOT NULL,
-    PROPERTYVALUE NVARCHAR(500) NULL,
-    -- 055, 056: the value's number (AddStaticValue)
-    PID INT NULL
+    PROPERTYVALUE NVARCHAR(500) NULL
 )
 GO
 CREATE TABLE FILEPROPERTIES (
@@ -159,7 +158,6 @@ CREATE TABLE FOLDERPROPERTIES (
     PROPERTYVALUE NVARCHAR(MAX) NULL
 )
 GO
-
 -- ==== 001 JalraVex ====
 
 CREATE TABLE ARC_POLICY (
@@ -499,7 +497,6 @@ CREATE TABLE EXP_DATAEXPORTJOBS (
     LASTFILEMODTIME DATETIME NULL
 )
 GO
-
 -- ==== Workflow (001 JalraVex.MelranexWorkflow): one column per property of the interface ====
 
 CREATE TABLE WFMASTER (
@@ -730,7 +727,6 @@ CREATE TABLE WFUSERACTIONS (
     ATTACHDOCSNAME_LOG NVARCHAR(MAX) NULL
 )
 GO
-
 -- ==== Suite-wide settings (014, 019, 039, 055 and most other parts) ====
 
 -- One row a setting; TAGCATEGORY 0 marks the mail account and alert settings (019).
@@ -741,7 +737,6 @@ CREATE TABLE SERVERSETTINGS (
     TAGCATEGORY INT NULL
 )
 GO
-
 -- ==== 014 ServerApplication (Server Manager) ====
 
 -- One row (SR_NO 1) of suite-wide settings: company name (frmServer_Load, activation), OCR, versions,
@@ -788,7 +783,6 @@ CREATE TABLE EMAILALERTFREQUENCY (
     APPLYSUBFDFLG BIT NULL
 )
 GO
-
 -- 014 frmServer: the Watch Folders / Advanced Import and Email Capture tabs (frmWatchFolderWizard, frmEmailCapture).
 -- One watch folder (ADVANCEDIMPORT 0) or advanced import (1); LOCAL_GLOBALWATCHFOLDER 1 for the server's own.
 CREATE TABLE WATCHFOLDER (
@@ -827,7 +821,6 @@ CREATE TABLE WATCHFOLDER (
     FILTEREXTENSION NVARCHAR(MAX) NULL
 )
 GO
-
 -- One mailbox that the e-mail capture service reads (PROTOCOLTYPE the protocol's name as cmbProtocol shows it).
 CREATE TABLE EMAILCAPTURE (
     EMAILCAPTUREID INT IDENTITY(1,1) NOT NULL PRIMARY KEY,
@@ -846,7 +839,6 @@ CREATE TABLE EMAILCAPTURE (
     EMAILINTERVALTIME INT NOT NULL DEFAULT 5
 )
 GO
-
 -- ==== 019 EmailSetup ====
 
 -- The queue of alert mails that 002 sends and 035 lists; EmailAlert empties it when alerts are switched off.
@@ -864,7 +856,6 @@ CREATE TABLE EMAILALERTQUEUE (
     ERRMSG NVARCHAR(MAX) NULL
 )
 GO
-
 -- ==== 039 DVUser (AD settings, external users, connected users, the login log) ====
 
 CREATE TABLE EXTERNALUSER (
@@ -907,7 +898,6 @@ CREATE TABLE USERLOGMASTER (
     USERTYPE NVARCHAR(20) NULL
 )
 GO
-
 -- ==== 055 OpenVault (the vault picker) ====
 
 -- Rights of users and groups on a security id: URIGHTS holds Y/N per right, in the order of modOpenvault.RIGHT
@@ -943,7 +933,8 @@ CREATE TABLE EXT_PROFILE_DETAIL (
     QUERY NVARCHAR(MAX) NULL,
     LOOKUP NVARCHAR(255) NULL,
     DSNNAME NVARCHAR(255) NULL,
-    INDEXRELATION NVARCHAR(MAX) NULL
+    INDEXRELATION NVARCHAR(MAX) NULL,
+    COLUMN_LIST NVARCHAR(MAX) NULL
 )
 GO
 -- Saved searches (SSNO 'SS....'); TYPEOFSEARCH 2 is the profile/full-text search of the picker.
@@ -996,7 +987,6 @@ CREATE TABLE SAVESEARCHPROFILE (
     WITHABOVE VARCHAR(10) NULL
 )
 GO
-
 -- ==== 056 ProfileProperty (the profile/index grid, frmEditProfile, frmAddStaticValue, frmFillMetadata) ====
 
 -- How a profile's indexes fill a file's name, description, notes or location (MAPPEDTO FLNAME, DESC, NOTES, BASLOC);
@@ -1027,7 +1017,6 @@ CREATE TABLE METADATA (
     MODIFIEDDATE DATETIME NULL
 )
 GO
-
 -- ==== 006 dvEForms (the e-form designer) ====
 
 CREATE TABLE EFORM_CATEGORY (
@@ -1076,7 +1065,6 @@ CREATE TABLE EFORM_VERSIONS (
     TABLEDETAIL NVARCHAR(MAX) NULL
 )
 GO
-
 -- ==== 031 dvWFTransitionActions ====
 
 -- Templates by kind: TEMPTYPE 'SE' security, 'AT' audit, 'PF' profile; USERTEMPLATE 1 for the ones users made.
@@ -1099,7 +1087,6 @@ CREATE TABLE SECTION (
     ORDERID INT NULL
 )
 GO
-
 -- ==== 032 dvWFHistory (workflow audit log, signature log) ====
 
 -- The workflow audit log: a copy of each workflow run (WFINSTANCEMASTER), its steps (WFINSTANCEDETAILS) and the
@@ -1159,7 +1146,6 @@ CREATE TABLE WFUSERACTIONS_LOG (
     ATTACHDOCSNAME NVARCHAR(MAX) NULL
 )
 GO
-
 -- One row a signature put on a file. CERTIFY: -1 signed, 0, 1 or 2 certified (the certify methods); FILEDELETED
 -- 1 once the file is deleted, when FILEPATH keeps where it was.
 CREATE TABLE SIGNATURE_LOG (
@@ -1174,7 +1160,6 @@ CREATE TABLE SIGNATURE_LOG (
     FILEPATH NVARCHAR(MAX) NULL
 )
 GO
-
 -- The users' signing certificates (also read by 014 frmAddDigCert/frmCertificateConfig and 023): the certificate
 -- (CRTFILE) and its key (PFXFILE); STATUS 0 valid, 2 revoked.
 CREATE TABLE CERTIFICATES (
@@ -1191,7 +1176,6 @@ CREATE TABLE CERTIFICATES (
     STATUS INT NOT NULL DEFAULT 0
 )
 GO
-
 -- ==== 007 dvFilenameTemplate, 053 dvFilenameTemplateListing, 013 SylaLin: file-name templates per profile ====
 
 -- TEMPLATETYPE 1: a name used before (013 saves each scanned file's name, shown as recent in 053's list);
@@ -1208,7 +1192,6 @@ CREATE TABLE FILENAMETEMPLATE (
     CREATEDBY CHAR(6) NULL
 )
 GO
-
 -- ==== 030 dvDocID (also 023 dvDocIDEdit) ====
 
 -- One row per cabinet with a Document-ID pattern: DOCID the pattern (<<CABNAME>>, <<FLFNAME>>, <<PFDNAME>>,
@@ -1221,7 +1204,6 @@ CREATE TABLE DOCIDSETTINGS (
     DOCID NVARCHAR(MAX) NULL
 )
 GO
-
 -- ==== 054 IndexRelations ====
 
 -- One index relation rule of a profile, with the columns of the control's dtIndexRelations rows. Stored rules
@@ -1243,7 +1225,6 @@ CREATE TABLE INDEXRELATIONRULES (
     EXT_ID VARCHAR(50) NULL
 )
 GO
-
 -- ==== 041 CustomFieldsControl ====
 
 -- A custom field: CFDATATYPE TEXT (free text with suggestions), STATIC (pick list), DATE or NUMERIC.
@@ -1270,7 +1251,6 @@ CREATE TABLE RTNRECORDCFVALUES (
     CUSTFIELDVALUE NVARCHAR(255) NULL
 )
 GO
-
 -- ==== 034 obveFen (automatic e-mail job wizard) and EmailJobConfig (052) ====
 
 -- One row per automatic e-mail job: its rule, schedule and message template. EMAILRESENDTIME is the time of day
@@ -1324,7 +1304,6 @@ GO
 -- 042's OCR service marks digitally signed PDFs (left as they are, OCR_FLAG 11) with DIGISIGN 1; 023 shows it.
 ALTER TABLE CONTAINER ADD DIGISIGN SMALLINT NULL
 GO
-
 -- ==== 002 EmailAlertService ====
 -- The events of the files and folders under an e-mail alert (EMAILALERTFREQUENCY) that its next digest lists.
 CREATE TABLE EMAILALERTEVENTS (
@@ -1348,7 +1327,6 @@ CREATE TABLE EMAILQUEUEIMMEDIATE (
     ERRMSG NVARCHAR(MAX) NULL
 )
 GO
-
 -- ==== 047 EmailCaptureService ====
 -- The capture service's time of the job's last run; the OAuth2 token of a job on a Microsoft 365 mailbox.
 ALTER TABLE EMAILCAPTURE ADD LASTRUNONLOCALMACHINE DATETIME NULL
@@ -1421,7 +1399,6 @@ CREATE TABLE FILEVERSION (
     DOCUMENT VARBINARY(MAX) NULL
 )
 GO
-
 -- ==== 052 dvAutoEml (one run of an automatic e-mail job): the log of the mails it sent ====
 CREATE TABLE SENTEMAILLOGTABLE (
     ID INT IDENTITY(1,1) NOT NULL PRIMARY KEY,
@@ -1453,7 +1430,6 @@ ALTER TABLE FOLDERSTRUCTURE ADD AUDITINHERIT BIT NOT NULL DEFAULT 1
 GO
 ALTER TABLE FOLDERSTRUCTURE ADD SELFDELETEFLAG CHAR(1) NULL
 GO
-
 -- ==== 046 WFEmailService (background jobs) ====
 -- The index values a watch folder gives the files it imports (the Watch Folders tab's index grid).
 CREATE TABLE WATCHFOLDERPROPERTY (
@@ -1467,7 +1443,6 @@ ALTER TABLE WFINSTANCEDETAILS ADD OVERDUESENT BIT NOT NULL DEFAULT 0
 GO
 ALTER TABLE WFINSTANCEDETAILS ADD EXPORTED BIT NOT NULL DEFAULT 0
 GO
-
 -- ==== 002 EmailAlertService: task and record reminders (023's task and records pages write these) ====
 -- Whether a user is mailed about his tasks: first character T for reminders of his own tasks, second for the
 -- tasks others assign to him (023's Task_Reminder, ClsDocumentTasks).
@@ -1543,7 +1518,6 @@ INSERT INTO EMAILTEMPLATE (TEMPLATETYPE, FROMNAME, FROMEMAIL, EMAILSUBJECT, EMAI
     'Records due on <DUE_DATE>',
     '&lt;USER_NAME&gt;,<BR></BR><BR></BR>These records checked out to you are due on &lt;DUE_DATE&gt;:&lt;RECORDS_LIST&gt;')
 GO
-
 -- ==== 046 WFEmailService: the advanced import of watch folders (014's watch folder wizard) ====
 -- The users and groups a watch folder's files are for.
 CREATE TABLE WATCHFOLDERSECURITY (
@@ -1632,5 +1606,56 @@ CREATE TABLE COLUMNWIDTH (
     COLWIDTH INT NULL,
     USERID CHAR(6) NOT NULL,
     LOGINFROM CHAR(1) NULL
+)
+GO
+-- ==== 014 Server Manager: the rules of an e-mail capture job ====
+-- One rule of a job (EMAILCAPTUREID), in RULEPRIORITY order, with where its mails and attachments are filed
+-- (the rule's filing: EMAILFILLINGID is the rule's RULEFILLINGID).
+CREATE TABLE EMAILCAPTURERULE (
+    RULEFILLINGID INT NOT NULL PRIMARY KEY,
+    EMAILCAPTUREID INT NOT NULL,
+    NAME NVARCHAR(255) NOT NULL,
+    DESCRIPTION NVARCHAR(MAX) NULL,
+    RULEPRIORITY INT NOT NULL DEFAULT 0,
+    RULELASTFETCHON NVARCHAR(50) NULL,
+    CAPTUREALL BIT NOT NULL DEFAULT 0,
+    MATCHALLRULES BIT NOT NULL DEFAULT 0,
+    RULESTATUS BIT NOT NULL DEFAULT 0,
+    ATTACHMENTSAVELOCATION NVARCHAR(MAX) NULL,
+    EMAILBODYSAVELOCATION NVARCHAR(MAX) NULL,
+    ATTACHMENTTYPE NVARCHAR(50) NULL,
+    ATTACHMENTCONDITION NVARCHAR(50) NULL,
+    ATTACHMENTVALUE NVARCHAR(MAX) NULL,
+    EMAILFILENAME NVARCHAR(MAX) NULL,
+    ATTACHMENTFILENAME NVARCHAR(MAX) NULL,
+    EMBEDDEDATTACHMENT NVARCHAR(10) NULL,
+    EMAILPROFILEID VARCHAR(6) NULL,
+    ATTACHMENTPROFILEID VARCHAR(6) NULL
+)
+GO
+-- A rule's criteria: the mail's FIELD (subject, sender ...) CONDITION FIELDVALUE.
+CREATE TABLE EMAILCAPTURECRITERIA (
+    RULEFILLINGID INT NOT NULL,
+    FIELD NVARCHAR(255) NOT NULL,
+    CONDITION NVARCHAR(50) NULL,
+    FIELDVALUE NVARCHAR(MAX) NULL
+)
+GO
+-- The index values given to the filed attachments (KIND 'A') and mails (KIND 'E') of a rule.
+CREATE TABLE EMAILCAPTUREPROPERTY (
+    EMAILFILLINGID INT NOT NULL,
+    KIND CHAR(1) NOT NULL,
+    PROPERTYID VARCHAR(6) NOT NULL,
+    PROPERTYVALUE NVARCHAR(MAX) NULL
+)
+GO
+-- The saved connections to outside databases that query-backed indexes read (frmDSNConnection, frmAddProperties).
+CREATE TABLE DSNCONNECTIONDATA (
+    DSNNAME NVARCHAR(255) NOT NULL PRIMARY KEY,
+    SERVERNAME NVARCHAR(255) NULL,
+    USERNAME NVARCHAR(255) NULL,
+    PASSWORD NVARCHAR(MAX) NULL,
+    DATABASENAME NVARCHAR(255) NULL,
+    DSNTYPE NVARCHAR(50) NULL
 )
 GO
