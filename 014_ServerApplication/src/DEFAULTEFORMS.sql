@@ -1,24 +1,29 @@
 -- Default rows of a new database: its eForms (none ship with this version: the eForm tables start empty) and,
 -- below, the administrator, the settings rows and the other rows the parts read at start. Run by setup after DVSBPROC.sql.
 USE [DVSB]
-GO
 
+GO
 -- ==== The other default rows of a new database ====
 
 -- 014: the administrator and the administrators group (frmLogin admits members of GR0001 only); setup sets the
 -- password afterwards (UPDATE USERMASTER SET PASSWARD=@PASSWARD WHERE USERID='UR0001').
 INSERT INTO GROUPMASTER (GROUPID, GROUPNAME) VALUES ('GR0001', 'Administrators')
+
 GO
 INSERT INTO USERMASTER (USERID, USERNAME, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN)
 VALUES ('UR0001', 'ADMIN', '1', 1, 0, 0, 0)
+
 GO
 INSERT INTO USERGROUP (GROUPID, USERID) VALUES ('GR0001', 'UR0001')
+
 GO
 -- 014: the one row of suite-wide settings.
 INSERT INTO SETTING (SR_NO, COMPANYNAME) VALUES (1, '')
+
 GO
 -- 039: AD sign-in off.
 INSERT INTO ADSETTINGS (ADENABLED) VALUES (0)
+
 GO
 -- Tags read at start: NFR (014 frmLogin), EFORMS (014 IsRegister updates it), ROOTNODE (the vault's root node: 055's
 -- tree and look-in box, 014, 039), OUQUERY (039).
@@ -26,6 +31,7 @@ INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('NFR', 'FALSE')
 INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('EFORMS', '')
 INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('ROOTNODE', 'Repository')
 INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('OUQUERY', '-1')
+
 GO
 -- 019: the mail account and alert settings (TAGCATEGORY 0) that RefreshEmailAlertFlags and the services read. A fresh
 -- install has no mail account (SMTPHOST empty keeps alerts off) and uses classic SMTP; booleans are stored as the text
@@ -38,22 +44,29 @@ INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL, TAGPARAM, TAGCATEGORY) VALUES
     ('OAUTH2DATA', '', NULL, 0), ('OAUTH2CONNECTED', 'False', NULL, 0), ('APPCLIENTID', '', NULL, 0),
     ('APPCLIENTPSWD', '', NULL, 0), ('SCHDBKP', 'False', 'False', 0), ('SERVICEDOWN', 'False', NULL, 0),
     ('DOCEXPORT', 'False', '100', 0)
+
 GO
 -- 039 dvLoginAttempts: failed logins before a user is locked (TAGVAL the count, TAGPARAM 'True' when on) and
 -- the two-factor options ('TRUE'/'FALSE'; 2FA_REMEMBER the days a device is remembered, NULL for never).
 INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL, TAGPARAM) VALUES ('LOGINATTEMPTSCOUNT', '3', 'False')
+
 GO
 INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('2FA_ENABLE', 'FALSE')
+
 GO
 INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('2FA_EMAIL', 'FALSE')
+
 GO
 INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('2FA_MOBILE', 'FALSE')
+
 GO
 INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('2FA_REMEMBER', NULL)
-GO
 
+GO
 -- 015: a new database is at the current release, the last of the database updater's version history.
 UPDATE SETTING SET DBVERSION = '17.0' WHERE SR_NO = 1
+
+GO
 -- 023: the web client's settings of the defaults user (UR0000, DEFAULTVALUE) and of the administrator (CURRENTVALUE)
 -- that the explorer reads at its start: left panel width, logout after idle minutes, tasks in a new tab, document
 -- preview shown and its width, profile panel shown and its width, search options on, tree sort order (0: date).
@@ -64,4 +77,5 @@ INSERT INTO USER_SETTINGS (USERID, TAGCODE, DEFAULTVALUE, CURRENTVALUE) VALUES
 ('UR0001', 'LEFTPANELWIDTH', '250', '250'), ('UR0001', 'WebLogOutOnBrowserIdle', '20', '20'), ('UR0001', 'ShowTaskInNewTab', '0', '0'),
 ('UR0001', 'WEBSHOWDOCUMENTPREVIEW', '1', '1'), ('UR0001', 'WebDocumentPreviewWidth', '400', '400'), ('UR0001', 'WebShowProfilePanel', '0', '0'),
 ('UR0001', 'WebProfilePanelWidth', '300', '300'), ('UR0001', 'General_EnableSearchOption', '1', '1'), ('UR0001', 'Tag123', '0', '0')
+
 GO

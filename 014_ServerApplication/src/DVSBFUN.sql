@@ -1,7 +1,7 @@
 -- Functions of the Melranex database. Run by setup (setupStatus.vb) after DVSBTABLE.sql.
 USE [DVSB]
-GO
 
+GO
 -- ==== 001 JalraVex ====
 
 -- 1 when the address book already holds EMAIL for the user (or as a shared entry, when the new
@@ -18,8 +18,8 @@ BEGIN
         SET @RESULT = 1
     RETURN @RESULT
 END
-GO
 
+GO
 -- 1 when the file or folder carries a flag.
 CREATE FUNCTION DBO.ISFLAGEXIST (@FFID VARCHAR(10))
 RETURNS BIT
@@ -32,8 +32,8 @@ BEGIN
         SET @RESULT = 1
     RETURN @RESULT
 END
-GO
 
+GO
 -- 1 when the flag on the file or folder asks for a new version when it is assigned.
 CREATE FUNCTION DBO.ISFLAGMAINTAINVERSION (@FFID VARCHAR(10))
 RETURNS BIT
@@ -47,8 +47,8 @@ BEGIN
         SET @RESULT = 1
     RETURN @RESULT
 END
-GO
 
+GO
 -- The names of a comma-separated list of user, group, file and folder IDs, comma-separated in
 -- the same order; an ID with no name keeps its place as an empty entry.
 CREATE FUNCTION DBO.GETNAMELIST (@IDS NVARCHAR(MAX))
@@ -88,8 +88,8 @@ BEGIN
     END
     RETURN @RESULT
 END
-GO
 
+GO
 -- The IDs of the files of a signature request, in order, comma-separated.
 CREATE FUNCTION DBO.SIGNREQUEST_FILEIDS (@TOKENID NVARCHAR(255))
 RETURNS NVARCHAR(MAX)
@@ -108,8 +108,8 @@ BEGIN
     END
     RETURN @RESULT
 END
-GO
 
+GO
 -- The path of a folder from the top of the vault, as \Bills\2024; '' for the top.
 CREATE FUNCTION DBO.FOLDERPATH (@FOLDERID VARCHAR(10))
 RETURNS NVARCHAR(MAX)
@@ -134,8 +134,8 @@ BEGIN
     END
     RETURN @RESULT
 END
-GO
 
+GO
 -- ==== 055 OpenVault ====
 
 -- "IDPATH>NAMEPATH" of a file or folder, from its cabinet down, e.g. 'FD00000001\FD00000002>Cabinet\Folder'; NULL
@@ -169,8 +169,8 @@ BEGIN
     IF @IDS IS NULL RETURN NULL
     RETURN @IDS + '>' + @NAMES
 END
-GO
 
+GO
 -- The name path part of ABSOLUTENAMEPATH ('Cabinet\Folder').
 CREATE FUNCTION DBO.NAMEPATH (@ID VARCHAR(10), @STATE CHAR(1))
 RETURNS NVARCHAR(MAX)
@@ -181,8 +181,8 @@ BEGIN
     IF @P IS NULL RETURN NULL
     RETURN SUBSTRING(@P, CHARINDEX('>', @P) + 1, LEN(@P))
 END
-GO
 
+GO
 -- 'T' when the file or folder exists and is not deleted, else 'F'.
 CREATE FUNCTION DBO.ISFILEFOLDEREXIST (@ID VARCHAR(10))
 RETURNS CHAR(1)
@@ -192,8 +192,8 @@ BEGIN
     IF EXISTS (SELECT 1 FROM CONTAINER WHERE FILEID = @ID AND FILEDELETEFLAG = 'N') RETURN 'T'
     RETURN 'F'
 END
-GO
 
+GO
 -- ==== 056 ProfileProperty ====
 
 -- The users and groups a user/group index offers. TAGS is the index's DYNAMIC_TAGS: 'all users♠all groups♠chosen♠'
@@ -234,8 +234,8 @@ BEGIN
     END
     RETURN
 END
-GO
 
+GO
 -- ==== 031 dvWFTransitionActions ====
 
 -- The names of the comma-separated index ids, comma-separated in the same order ('' for an id no longer in
@@ -272,8 +272,8 @@ BEGIN
     END
     RETURN @RESULT
 END
-GO
 
+GO
 -- The data types (TEXT, NUMERIC, DATE, USERGROUP ...) of the comma-separated index ids, paired as above.
 CREATE FUNCTION DBO.WF_GETINDEXTYPELIST (@IDS NVARCHAR(MAX))
 RETURNS NVARCHAR(MAX)
@@ -307,8 +307,8 @@ BEGIN
     END
     RETURN @RESULT
 END
-GO
 
+GO
 -- The name paths ('Cabinet\Folder\File') of the comma-separated document ids of a relate-to action, joined by
 -- @SEP; 'FALSE' for one that is deleted or gone; '-1' when no id is given.
 CREATE FUNCTION DBO.WF_GETDOCNAMEPATHLIST (@IDS NVARCHAR(MAX), @SEP NVARCHAR(10))
@@ -346,8 +346,8 @@ BEGIN
     END
     RETURN @RESULT
 END
-GO
 
+GO
 -- ==== 032 dvWFHistory ====
 
 -- The last part of a path ('Cabinet\Folder\a.pdf' gives 'a.pdf').
@@ -358,8 +358,8 @@ BEGIN
     IF @PATH IS NULL RETURN NULL
     RETURN REVERSE(LEFT(REVERSE(@PATH), CHARINDEX('\', REVERSE(@PATH) + '\') - 1))
 END
-GO
 
+GO
 -- The ID paths (ABSOLUTENAMEPATH's 'FD..\FD..\FL..' part) of a comma-separated list of file IDs, comma-separated,
 -- so that a folder's ID is found in the list of every run on a document below it.
 CREATE FUNCTION DBO.WF_GETDOCPATHLIST (@DOCIDS NVARCHAR(MAX))
@@ -393,8 +393,8 @@ BEGIN
     END
     RETURN @RESULT
 END
-GO
 
+GO
 -- ==== 035 EmailLog ====
 
 -- The name paths ('Cabinet\Folder\File') of the comma-separated file IDs, joined by @SEP; IDs of missing or deleted
@@ -428,8 +428,8 @@ BEGIN
     END
     RETURN @RESULT
 END
-GO
 
+GO
 -- ==== 016 dvUserDefaults (through 024 dvAttachment.GetUserIDs; also 023) ====
 
 -- The user IDs of a comma-separated list of user and group IDs, comma-separated, each once (in ID
@@ -472,8 +472,8 @@ BEGIN
     END
     RETURN @RESULT
 END
-GO
 
+GO
 -- ==== 030 dvDocID (also 023 dvDocIDEdit) ====
 
 -- S: the current position of a cabinet's counter, or of the global counter for 'FD99999999'; no row when none.
@@ -481,6 +481,7 @@ CREATE FUNCTION DOCID_GETCURRENTPOSITION (@FID VARCHAR(10))
 RETURNS TABLE
 AS
 RETURN (SELECT CURRENTPOSITION AS S FROM DOCIDSETTINGS WHERE CABINETID = @FID AND CURRENTPOSITION IS NOT NULL)
+
 GO
 -- The extension of a file name, after its last '.' ('' without one): 042 picks its PDFs and TIFFs by it, 014's
 -- report counts files by it. The callers pass 0 as @MODE.
@@ -499,8 +500,8 @@ BEGIN
     IF @I = 0 RETURN ''
     RETURN SUBSTRING(@FILENAME, @I + 1, LEN(@FILENAME))
 END
-GO
 
+GO
 -- ==== clsFileStream (004; 005, 022, 025, 038) and the downloads of 002, 009, 040, 042, 052 ====
 
 -- The stored size of a document: INIT 0 a file's DOCUMENT in CONTAINER, 1 a file version's in FILEVERSION; 2 (a
@@ -512,28 +513,18 @@ BEGIN
     IF @INIT = '1' RETURN ISNULL((SELECT DATALENGTH(DOCUMENT) FROM FILEVERSION WHERE FILEID = @FID), 0)
     RETURN ISNULL((SELECT DATALENGTH(DOCUMENT) FROM CONTAINER WHERE FILEID = @FID AND @INIT = '0'), 0)
 END
-GO
 
+GO
 -- 1 when the user is in the administrators' group (GR0001), for the client's session start (009).
 CREATE FUNCTION DBO.ISADMINUSER (@UID CHAR(6))
 RETURNS BIT
 AS
 BEGIN
     IF EXISTS (SELECT 1 FROM USERGROUP WHERE GROUPID = 'GR0001' AND USERID = @UID) RETURN 1
-
--- ==== 023 EvlaVia (Main: the workflow report menus) ====
-
--- 1 when the user is a manager of some workflow (WFMASTER.MANAGERS: user and group IDs, comma-separated), else 0.
-CREATE FUNCTION DBO.WF_ISUSERWFMANAGER (@UID CHAR(6))
-RETURNS BIT
-AS
-BEGIN
-    IF EXISTS (SELECT 1 FROM WFMASTER WHERE ',' + DBO.WF_GETUSERIDS(MANAGERS, NULL, NULL) + ',' LIKE '%,' + RTRIM(@UID) + ',%')
-        RETURN 1
     RETURN 0
 END
-GO
 
+GO
 -- A file name not yet used in the folder: the name itself, else 'name (n).ext' with the smallest free n.
 CREATE FUNCTION DBO.FILEMAXNAME (@FNAME NVARCHAR(255), @FID VARCHAR(10))
 RETURNS NVARCHAR(255)
@@ -559,6 +550,22 @@ BEGIN
         SET @N = @N + 1
     END
     RETURN @NAME
+END
+
+GO
+-- ==== 023 EvlaVia (Main: the workflow report menus) ====
+
+-- 1 when the user is a manager of some workflow (WFMASTER.MANAGERS: user and group IDs, comma-separated), else 0.
+CREATE FUNCTION DBO.WF_ISUSERWFMANAGER (@UID CHAR(6))
+RETURNS BIT
+AS
+BEGIN
+    IF EXISTS (SELECT 1 FROM WFMASTER WHERE ',' + DBO.WF_GETUSERIDS(MANAGERS, NULL, NULL) + ',' LIKE '%,' + RTRIM(@UID) + ',%')
+        RETURN 1
+    RETURN 0
+END
+
+GO
 -- 1 when the user laid out the grid's columns for the folder (FOLDERSETTING rows other than the sort order
 -- 'SO0000'), else 0 (023 ClsGrid).
 CREATE FUNCTION DBO.ISCUSTOMISECOLUMN (@FOLDERID VARCHAR(10), @USERID CHAR(6))
@@ -569,4 +576,5 @@ BEGIN
         RETURN 1
     RETURN 0
 END
+
 GO
