@@ -164,6 +164,17 @@ Module ModMain
             btnCheckout.ShowText = True
             btnCheckout.CommandHandler = New dvCommandHandler()
             gallery1.Items.Add(btnCheckout)
+            ''________________________View______________________________
+            btnView.Id = "btnView"
+            btnView.IsToolTipEnabled = True
+            btnView.ToolTip = "View"
+            btnView.Orientation = System.Windows.Controls.Orientation.Vertical
+            btnView.Size = RibbonItemSize.Large
+            btnView.Text = "View"
+            btnView.CommandParameter = "BigButtonCommand "
+            btnView.ShowText = True
+            btnView.CommandHandler = New dvCommandHandler()
+            gallery1.Items.Add(btnView)
 
             Dim panel As RibbonPanel = New RibbonPanel
             panel.Source = panelSrc
