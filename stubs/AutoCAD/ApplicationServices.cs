@@ -7,12 +7,14 @@ using Autodesk.AutoCAD.DatabaseServices;
 
 namespace Autodesk.AutoCAD.ApplicationServices
 {
-    // The host program; making it is the host's start: an empty document collection and the ribbon.
+    // The host program; making it is the host's start: the ribbon and, as AutoCAD starts, one new drawing
+    // (Drawing1.dwg, not yet saved) in the document collection.
     public class Application
     {
         public Application()
         {
             Core.Application.DocumentManager = new DocumentCollection();
+            Core.Application.DocumentManager.Add(new Document(Core.Application.DocumentManager, "Drawing1.dwg", new byte[0]));
             Autodesk.Windows.ComponentManager.Ribbon = new Autodesk.Windows.RibbonControl();
         }
         public static DocumentCollection DocumentManager { get { return Core.Application.DocumentManager; } }
@@ -23,9 +25,9 @@ namespace Autodesk.AutoCAD.ApplicationServices
         internal readonly List<Document> docs = new List<Document>();
         public int Count { get { return docs.Count; } }
         public Document MdiActiveDocument { get; set; }
-        public Document Open(string fileName)
+        public Document Open(string fileName) { return Add(new Document(this, fileName, File.ReadAllBytes(fileName))); }
+        internal Document Add(Document doc)
         {
-            var doc = new Document(this, fileName);
             docs.Add(doc);
             MdiActiveDocument = doc;
             return doc;
@@ -40,10 +42,10 @@ namespace Autodesk.AutoCAD.ApplicationServices
     public class Document
     {
         private readonly DocumentCollection owner;
-        internal Document(DocumentCollection owner, string fileName)
+        internal Document(DocumentCollection owner, string fileName, byte[] content)
         {
             this.owner = owner;
-            Database = new Database(this, File.ReadAllBytes(fileName));
+            Database = new Database(this, content);
             Name = fileName;
             Window = new Window(this);
         }
