@@ -1,0 +1,124 @@
+Imports System.Reflection
+Imports Autodesk.Windows
+Imports DVImport
+
+' The add-in as AutoCAD runs it: the stand-in host application, the add-in's Initialize, drawings opened in the host
+' and the ribbon buttons pressed (the ribbon hands the pressed button to its command). The user's part in the
+' client's dialogs is done through Boxes.
+<Collection("db")>
+Public Class MelranexAutocadPluginTests
+    Private Shared acad As Autodesk.AutoCAD.ApplicationServices.Application
+    Private ReadOnly fx As SqlServerFixture
+    Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "MelranexAutocadPlugin.Tests", Guid.NewGuid.ToString("N"))
+
+    ' The host starts once (the ribbon's buttons are the module's own); the client's session and the add-in's own
+    ' connection are made from the stored password through the placeholder key, which gives none: the test hands
+    ' both the connection the settings name.
+    Public Sub New(fx As SqlServerFixture)
+        Me.fx = fx
+        Directory.CreateDirectory(dir)
+        If acad IsNot Nothing Then Return
+        acad = New Autodesk.AutoCAD.ApplicationServices.Application
+        Dim db As New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
+        MainModule.objDB = db
+        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
+        GetType(OpenVault.frmOpenvault).Assembly.GetType("OpenVault.modOpenvault").GetField("objDB").SetValue(Nothing, db)
+        Call New MelranexAutocadPlugin.MelranexApplication().Initialize()
+        GetType(MelranexAutocadPlugin.MelranexApplication).Assembly.GetType("MelranexAutocadPlugin.ModMain").GetField("objdb").SetValue(Nothing, db)
+    End Sub
+
+    Private Shared Function Buttons() As RibbonButton()
+        Return ComponentManager.Ribbon.Tabs.Single(Function(t) t.Title = "Melranex").Panels.SelectMany(Function(p) p.Source.Items).OfType(Of RibbonGallery).SelectMany(Function(g) g.Items).OfType(Of RibbonButton).ToArray
+    End Function
+
+    ' Presses the button named; the repository dialog, when it opens, picks the document fileId (in FD00000001).
+    Private Shared Function Press(ByVal text As String, Optional ByVal fileId As String = Nothing) As List(Of String)
+        Dim btn As RibbonButton = Buttons().Single(Function(b) b.Text = text)
+        Using bx As New Boxes
+            bx.On(Of frmAddFileFolder)(Sub(f)
+                                           Using b2 As New Boxes
+                                               b2.On(Of OpenVault.frmOpenvault)(Sub(ov)
+                                                                                    ov.arrIDPath.Add("CB00000001\FD00000001")
+                                                                                    ov.arrNamePath.Add("Repository\Main\Drawings")
+                                                                                    ov.DialogResult = DialogResult.OK
+                                                                                End Sub)
+                                               GetType(frmAddFileFolder).GetMethod("cmdPath_ButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).Invoke(f, {f.cmdPath, Nothing})
+                                           End Using
+                                           f.PropProf.ProfileId = "PR0001"
+                                           f.cmdImport.PerformClick()
+                                       End Sub)
+            If fileId IsNot Nothing Then bx.On(Of OpenVault.frmOpenvault)(Sub(ov)
+                                                                              ov.arrIDPath.Add("CB00000001\FD00000001\" & fileId)
+                                                                              ov.arrNamePath.Add("Repository\Main\Drawings\x.dwg")
+                                                                              ov.DialogResult = DialogResult.OK
+                                                                          End Sub)
+            btn.CommandHandler.Execute(btn)
+            Return bx.Texts
+        End Using
+    End Function
+
+    Private Function OpenDrawing(ByVal name As String, ByVal content As String) As String
+        Dim p As String = Path.Combine(dir, name)
+        File.WriteAllText(p, content)
+        acad.DocumentManager.Open(p)
+        Return p
+    End Function
+
+    <Fact>
+    Public Sub InitializeBuildsTheMelranexTabWithItsSixButtons()
+        Assert.Equal({"Save", "CheckIn", "Undo CheckOut", "SaveAs", "CheckOut", "View"}, Buttons().Select(Function(b) b.Text).ToArray)
+        Assert.All(Buttons(), Sub(b) Assert.IsType(Of MelranexAutocadPlugin.dvCommandHandler)(b.CommandHandler))
+    End Sub
+
+    <Fact>
+    Public Sub SavePutsTheActiveDrawingIntoTheRepository()
+        OpenDrawing("plan.dwg", "AC1027 plan")
+        Press("Save")
+        Assert.Equal(Text.Encoding.UTF8.GetBytes("AC1027 plan"), CType(SqlServerFixture.Scalar("SELECT DOCUMENT FROM CONTAINER WHERE FILENAME='plan.dwg' AND FOLDERID='FD00000001'"), Byte()))
+        SqlServerFixture.Scalar("DELETE FROM CONTAINER")
+    End Sub
+
+    ' CheckOut opens the checked-out copy in the host; CheckIn closes it and files it as the drawing's new version.
+    <Fact>
+    Public Sub CheckOutOpensTheDrawingAndCheckInFilesItAsANewVersion()
+        OpenDrawing("section.dwg", "AC1027 section")
+        Press("Save")
+        Dim id As String = CStr(SqlServerFixture.Scalar("SELECT FILEID FROM CONTAINER WHERE FILENAME='section.dwg'"))
+        Press("CheckOut", id)
+        Dim local As String = acad.DocumentManager.MdiActiveDocument.Name
+        Assert.Contains(id, local)
+        Assert.Equal("UR0001", CStr(SqlServerFixture.Scalar("SELECT CHECKOUTBY FROM CONTAINER WHERE FILEID=@p0", id)))
+        Assert.True(Buttons().Single(Function(b) b.Text = "CheckIn").IsEnabled)
+        Press("CheckIn")
+        Assert.NotEqual(local, acad.DocumentManager.MdiActiveDocument?.Name)
+        Assert.Equal(2, CInt(SqlServerFixture.Scalar("SELECT VERSIONS FROM CONTAINER WHERE FILEID=@p0", id)))
+        Assert.False(CBool(SqlServerFixture.Scalar("SELECT CHECKOUTFLG FROM CONTAINER WHERE FILEID=@p0", id)))
+        Assert.Equal(1, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM FILEVERSION WHERE FILEID=@p0", id & "00001")))
+        SqlServerFixture.Scalar("DELETE FROM CONTAINER")
+    End Sub
+
+    ' A drawing that was not checked out from the repository is not checked in; a user without the right to make
+    ' versions cannot check in the drawing he has checked out.
+    <Fact>
+    Public Sub CheckInIsRefusedOutsideTheRepositoryAndWithoutTheRight()
+        OpenDrawing("sketch.dwg", "AC1027 sketch")
+        Assert.Contains(Boxes.Res("msg2"), Press("CheckIn"))
+        Assert.Equal(0, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM CONTAINER")))
+        Press("Save")
+        Dim id As String = CStr(SqlServerFixture.Scalar("SELECT FILEID FROM CONTAINER WHERE FILENAME='sketch.dwg'"))
+        Press("CheckOut", id)
+        fx.SetRegistry(Microsoft.Win32.Registry.CurrentUser, "Software\Melranex\DVSB", "SYSLG", "UR0002")
+        Dim texts As List(Of String)
+        Try
+            texts = Press("CheckIn")
+        Finally
+            fx.SetRegistry(Microsoft.Win32.Registry.CurrentUser, "Software\Melranex\DVSB", "SYSLG", "UR0001")
+        End Try
+        Assert.Contains(Boxes.Res("msg3"), texts)
+        Assert.Equal(1, CInt(SqlServerFixture.Scalar("SELECT VERSIONS FROM CONTAINER WHERE FILEID=@p0", id)))
+        Assert.True(CBool(SqlServerFixture.Scalar("SELECT CHECKOUTFLG FROM CONTAINER WHERE FILEID=@p0", id)))
+        Press("Undo CheckOut")
+        Assert.False(CBool(SqlServerFixture.Scalar("SELECT CHECKOUTFLG FROM CONTAINER WHERE FILEID=@p0", id)))
+        SqlServerFixture.Scalar("DELETE FROM CONTAINER")
+    End Sub
+End Class
