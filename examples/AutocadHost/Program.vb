@@ -69,7 +69,7 @@ Module Program
             If Not f.Visible OrElse done.Contains(f) Then Continue For
             If f.GetType().Name = "MessageBoxForm" Then
                 done.Add(f)
-                Console.WriteLine("  message: " & String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)))
+                Console.WriteLine("  message: " & CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)).Split(ChrW(10))(0))
                 f.DialogResult = DialogResult.OK
             ElseIf TypeOf f Is DVImport.frmAddFileFolder Then
                 done.Add(f)
