@@ -9,7 +9,7 @@ Imports Microsoft.Win32
 ' button the drawing's row in the database is printed.
 ' Usage: AutocadHost.exe drawing button [button ...]   (Save, CheckIn, "Undo CheckOut", SaveAs, CheckOut, View)
 Module Program
-    Private strFolderID, strProfileID, strName As String
+    Private strFolderID, strProfileID, strName, strConn As String
     Private ReadOnly done As New HashSet(Of Form)
 
     Sub Main(ByVal args() As String)
@@ -19,7 +19,6 @@ Module Program
         Dim acad As New Autodesk.AutoCAD.ApplicationServices.Application
         ' The client's session (009) and the add-in's own connection are made from the stored password through the
         ' placeholder key, which gives none: the host hands both the connection the settings name.
-        Dim strConn As String
         Using key As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False), srv As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", False)
             strConn = GalbeRio.ModMain.GetSQLConnectionStringBuilder(key.GetValue("SQLINSTANCENAME"), "DVSBSA", srv.GetValue("DVSBSa"), key.GetValue("DBNAME"), "True", "True")
         End Using
@@ -86,7 +85,13 @@ Module Program
                     ov.arrIDPath.Add(strFolderID)
                     ov.arrNamePath.Add("Repository\Imports")
                 Else
-                    Dim strFileID As String = DVImport.MainModule.objDB.cmdExecuteScalar("SELECT MAX(FILEID) FROM CONTAINER WHERE FOLDERID = '" & strFolderID & "' AND FILENAME = '" & strName.Replace("'", "''") & "'").ToString
+                    Dim strFileID As String
+                    Using c As New SqlClient.SqlConnection(strConn), cmd As New SqlClient.SqlCommand("SELECT MAX(FILEID) FROM CONTAINER WHERE FOLDERID = @F AND FILENAME = @N", c)
+                        c.Open()
+                        cmd.Parameters.AddWithValue("@F", strFolderID)
+                        cmd.Parameters.AddWithValue("@N", strName)
+                        strFileID = cmd.ExecuteScalar().ToString
+                    End Using
                     ov.arrIDPath.Add(strFolderID & "\" & strFileID)
                     ov.arrNamePath.Add("Repository\Imports\" & strName)
                 End If
