@@ -149,6 +149,7 @@ Module ModMain
     Public IsCheckInClick As Boolean = False
     Public ArrCheckOutDocument As New Hashtable
     Public ArrOpenDocument As New Hashtable
+    Public HashOpenDocuments As New Hashtable
 
     ''' <summary>
     ''' Unlike the other flags, these start True, so both vault save buttons are enabled before any
