@@ -8,5 +8,6 @@ key.SetValue("SYSLG", "UR0001");
 key.SetValue("SQLINSTANCENAME", "127.0.0.1," + port);
 key.SetValue("DBNAME", db);
 key.SetValue("LNCULTURE", "en-US");
+key.SetValue("LIn", "True");   // signed in: the add-ins ask for it (and a running dvClient) before each job
 key.Close();
 System.Console.WriteLine("client settings set: SYSLG=UR0001 SQLINSTANCENAME=127.0.0.1," + port + " DBNAME=" + db);

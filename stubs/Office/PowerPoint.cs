@@ -39,7 +39,7 @@ namespace Microsoft.Office.Interop.PowerPoint
         }
 
         // The host swallows an add-in handler's exception, as Office does.
-        private static void Raise(Action a) { try { a(); } catch (Exception e) { Console.Error.WriteLine(e); } }
+        private static void Raise(Action a) { try { a(); } catch (Exception e) { Console.Error.WriteLine("add-in handler: " + e.GetType().Name + ": " + e.Message); } }
         internal void Opened(Presentation p)
         {
             if (PresentationOpen != null) Raise(() => PresentationOpen(p));
