@@ -23,6 +23,7 @@ Module ModMain
 	Public blnTestCheckin As Boolean
 	Public ArrCheckOutDocument As New Hashtable
 	Public ArrOpenDocument As New Hashtable
+	Public HashOpenDocuments As New Hashtable
 
 	Public blnSaveToLocal_fromImport As Boolean = False
 	Public blnBackstageOpen As Boolean = False

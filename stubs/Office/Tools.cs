@@ -16,6 +16,7 @@ namespace Microsoft.Office.Tools
     public class Factory
     {
         public Ribbon.RibbonFactory GetRibbonFactory() { return new Ribbon.RibbonFactory(); }
+        public Excel.Workbook GetVstoObject(Interop.Excel.Workbook workbook) { return new Excel.Workbook(workbook); }
         public CustomTaskPaneCollection CreateCustomTaskPaneCollection(IServiceProvider serviceProvider, object container, string name, string identifier, object owner)
         {
             return new CustomTaskPaneCollection();
