@@ -139,7 +139,7 @@ Public Class MelranexPanel
         Try
             If profProperty.AllowEdit = False Then
                 ' Editing needs the CREATEVERSION right. Without it, the click does nothing.
-                If FileFolderRight(fileID, RIGHT.CREATEVERSION, currentUserID) Then
+                If FileFolderRight(fileID, ModMain.RIGHT.CREATEVERSION, currentUserID) Then
 
                     profProperty.AllowEdit = True
                     profProperty.Focus()

@@ -34,6 +34,9 @@ Module ModMain
     Public ArrCheckOutDocument As New Hashtable    'e-BinderDV
 
     Public ArrOpenDocument As New Hashtable    'e-BinderDV
+    Public HashOpenDocuments As New Hashtable
+    Public blnOpenforview As Boolean = False
+    Public dvfilenamepath As String = String.Empty
 
     ''' <summary>
     ''' The numbers are passed unchanged to the FILEFOLDERRIGHT procedure as RIGHTID, so do not

@@ -1,0 +1,139 @@
+// Stand-in for Word's object model (Microsoft.Office.Interop.Word): an Application whose documents
+// are files opened from disk (path, name, Save/SaveAs writing the file) and the events the add-in handles. Text
+// is not modelled: a document is its file.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using Microsoft.Office.Core;
+
+namespace Microsoft.Office.Interop.Word
+{
+    public enum WdSaveFormat { wdFormatDocument = 0, wdFormatPDF = 17, wdFormatXMLDocument = 12, wdFormatDocumentDefault = 16 }
+
+    public delegate void ApplicationEvents4_DocumentOpenEventHandler(Document Pres);
+    public delegate void ApplicationEvents4_DocumentBeforeCloseEventHandler(Document Pres, ref bool Cancel);
+    public delegate void ApplicationEvents4_WindowActivateEventHandler(Document Pres, Window Wn);
+    public delegate void ApplicationEvents4_WindowDeactivateEventHandler(Document Pres, Window Wn);
+
+    public class Window { public Document Document { get; internal set; } }
+
+    public class Application
+    {
+        public event ApplicationEvents4_DocumentOpenEventHandler DocumentOpen;
+        public event ApplicationEvents4_DocumentBeforeCloseEventHandler DocumentBeforeClose;
+        public event ApplicationEvents4_WindowActivateEventHandler WindowActivate;
+        public event ApplicationEvents4_WindowDeactivateEventHandler WindowDeactivate;
+
+        public Application() { Documents = new Documents(this); }
+        public string Version { get { return "16.0"; } }
+        public Documents Documents { get; private set; }
+        public Document ActiveDocument
+        {
+            get
+            {
+                if (Documents.Count == 0) throw new InvalidOperationException("No document is open.");
+                return Documents.Active;
+            }
+        }
+
+        // The host swallows an add-in handler's exception, as Office does.
+        private static void Raise(Action a) { try { a(); } catch (Exception e) { Console.Error.WriteLine("add-in handler: " + e.GetType().Name + ": " + e.Message); } }
+        internal void Opened(Document p)
+        {
+            if (DocumentOpen != null) Raise(() => DocumentOpen(p));
+            if (WindowActivate != null) Raise(() => WindowActivate(p, p.Window));
+        }
+        internal bool BeforeClose(Document p)
+        {
+            bool cancel = false;
+            if (DocumentBeforeClose != null) Raise(() => DocumentBeforeClose(p, ref cancel));
+            if (!cancel && WindowDeactivate != null) Raise(() => WindowDeactivate(p, p.Window));
+            return cancel;
+        }
+    }
+
+    public class Documents : IEnumerable
+    {
+        private readonly Application app;
+        private readonly List<Document> list = new List<Document>();
+        private int untitled;
+        internal Documents(Application a) { app = a; }
+        internal Document Active { get { return list[list.Count - 1]; } }
+        public int Count { get { return list.Count; } }
+        public Document this[object index]
+        {
+            get { return index is string ? list.First(p => string.Equals(p.Name, (string)index, StringComparison.OrdinalIgnoreCase)) : list[Convert.ToInt32(index) - 1]; }
+        }
+        public IEnumerator GetEnumerator() { return list.ToList().GetEnumerator(); }
+
+        public Document Open(string FileName, object ConfirmConversions = null, object ReadOnly = null, object AddToRecentFiles = null)
+        {
+            if (!File.Exists(FileName)) throw new FileNotFoundException("Word could not open the file.", FileName);
+            var p = new Document(app, Path.GetFullPath(FileName)) { ReadOnly = ReadOnly is bool && (bool)ReadOnly };
+            list.Add(p);
+            app.Opened(p);
+            return p;
+        }
+        public Document Add(object Template = null, object NewTemplate = null, object DocumentType = null, object Visible = null)
+        {
+            var p = new Document(app, null) { untitledName = "Document" + (++untitled) };
+            list.Add(p);
+            app.Opened(p);
+            return p;
+        }
+        internal void Remove(Document p) { list.Remove(p); }
+    }
+
+    public class Document
+    {
+        private readonly Application app;
+        private string fullName;
+        internal Document(Application a, string file) { app = a; fullName = file; Saved = true; Window = new Window { Document = this }; rng = new Range(this); }
+        internal Window Window { get; private set; }
+        internal byte[] Content { get; set; }
+
+        internal string untitledName;
+        public string Name { get { return fullName == null ? untitledName : System.IO.Path.GetFileName(fullName); } }
+        public string FullName { get { return fullName ?? Name; } }
+        public string Path { get { return fullName == null ? "" : System.IO.Path.GetDirectoryName(fullName); } }
+        public bool Saved { get; set; }
+        public bool ReadOnly { get; internal set; }
+        private readonly Range rng;
+        public Range Range(object Start = null, object End = null) { return rng; }
+
+        private byte[] Bytes() { return fullName != null && File.Exists(fullName) ? File.ReadAllBytes(fullName) : (Content ?? new byte[0]); }
+        public void Save()
+        {
+            if (fullName == null) throw new InvalidOperationException("An untitled document is saved with SaveAs.");
+            File.WriteAllBytes(fullName, Bytes());
+            Saved = true;
+        }
+        public void SaveAs2(object FileName = null, object FileFormat = null)
+        {
+            var target = System.IO.Path.GetFullPath((string)FileName);
+            var b = Bytes();
+            File.WriteAllBytes(target, b);
+            fullName = target;
+            Saved = true;
+        }
+                public void Close(object SaveChanges = null, object OriginalFormat = null, object RouteDocument = null)
+        {
+            if (app.BeforeClose(this)) return;
+            app.Documents.Remove(this);
+        }
+    }
+
+    public class Range
+    {
+        private readonly Document owner;
+        internal Range(Document p) { owner = p; }
+        /// <summary>The file's content becomes this document's (text is not modelled).</summary>
+        public void InsertFile(string FileName, object Range = null, object ConfirmConversions = null, object Link = null, object Attachment = null)
+        {
+            owner.Content = File.ReadAllBytes(FileName);
+            owner.Saved = false;
+        }
+    }
+}
