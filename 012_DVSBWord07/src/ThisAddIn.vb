@@ -50,6 +50,8 @@ IRibbonExtensibility
             ' comes before every IPC message. At startup its failure is ignored so the add-in
             ' still loads.
             Call DVImport.MainModule.Main(New String(0) {})
+            ' The session's user settings, which this add-in and its panel read through ModMain.
+            objUserDefaults = DVImport.MainModule.objUserDefaults
         Catch ex As Exception
 
         End Try

@@ -9,11 +9,11 @@ Imports Excel = Microsoft.Office.Interop.Excel
 Module Program
     Sub Main(ByVal args() As String)
         UserPart.Answering()
+        UserPart.Connect(Path.GetFileName(args(0)))
         Dim app As New Excel.Application
         Dim addin As DVSBExcel07.ThisAddIn = AddInHost.Load(Of DVSBExcel07.ThisAddIn)(app)
         AddInHost.Start(addin)
         Dim ribbon = AddInHost.LoadRibbon(addin, "Microsoft.Excel.Workbook")
-        UserPart.Connect(Path.GetFileName(args(0)))
         GetType(DVSBExcel07.ThisAddIn).Assembly.GetType("DVSBExcel07.ModMain").GetField("objdb").SetValue(Nothing, DVImport.MainModule.objDB)
         app.Workbooks.Open(Path.GetFullPath(args(0)))
         For Each callback As String In args.Skip(1)

@@ -9,11 +9,11 @@ Imports PowerPoint = Microsoft.Office.Interop.PowerPoint
 Module Program
     Sub Main(ByVal args() As String)
         UserPart.Answering()
+        UserPart.Connect(Path.GetFileName(args(0)))
         Dim app As New PowerPoint.Application
         Dim addin As DVSBPowerpoint07.ThisAddIn = AddInHost.Load(Of DVSBPowerpoint07.ThisAddIn)(app)
         AddInHost.Start(addin)
         Dim ribbon = AddInHost.LoadRibbon(addin, "Microsoft.PowerPoint.Presentation")
-        UserPart.Connect(Path.GetFileName(args(0)))
         GetType(DVSBPowerpoint07.ThisAddIn).Assembly.GetType("DVSBPowerpoint07.ModMain").GetField("objdb").SetValue(Nothing, DVImport.MainModule.objDB)
         app.Presentations.Open(Path.GetFullPath(args(0)))
         For Each callback As String In args.Skip(1)

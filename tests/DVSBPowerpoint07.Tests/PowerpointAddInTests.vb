@@ -16,17 +16,17 @@ Public Class PowerpointAddInTests
 
     Public Sub New(fx As SqlServerFixture)
         Directory.CreateDirectory(dir)
+        ' The session start decrypts the stored password through the placeholder key, which gives none: the test
+        ' hands the session and the add-in the connection the settings name.
+        MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
+        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
+        GetType(OpenVault.frmOpenvault).Assembly.GetType("OpenVault.modOpenvault").GetField("objDB").SetValue(Nothing, MainModule.objDB)
         If addin Is Nothing Then
             app = New PowerPoint.Application
             addin = AddInHost.Load(Of ThisAddIn)(app)
             AddInHost.Start(addin)
             ribbon = AddInHost.LoadRibbon(addin, "Microsoft.PowerPoint.Presentation")
         End If
-        ' The session start decrypts the stored password through the placeholder key, which gives none: the test
-        ' hands the session and the add-in the connection the settings name.
-        MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
-        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
-        GetType(OpenVault.frmOpenvault).Assembly.GetType("OpenVault.modOpenvault").GetField("objDB").SetValue(Nothing, MainModule.objDB)
         GetType(ThisAddIn).Assembly.GetType("DVSBPowerpoint07.ModMain").GetField("objdb").SetValue(Nothing, MainModule.objDB)
         MainModule.Main(New String(0) {})
         For Each p As PowerPoint.Presentation In app.Presentations
