@@ -67,7 +67,7 @@ Module UserPart
             If Not f.Visible OrElse done.Contains(f) Then Continue For
             done.Add(f)
             If f.GetType().Name = "MessageBoxForm" Then
-                Console.WriteLine("Message: " & CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)).Split(ChrW(10))(0) & If(Environment.GetEnvironmentVariable("ADDIN_TRACE") Is Nothing, "", CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f))))
+                Console.WriteLine("Message: " & CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)).Split(ChrW(10))(0))
                 f.DialogResult = DialogResult.OK
             ElseIf TypeOf f Is frmAddFileFolder Then
                 Dim dlg As frmAddFileFolder = CType(f, frmAddFileFolder)
