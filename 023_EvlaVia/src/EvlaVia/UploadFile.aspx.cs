@@ -35,7 +35,7 @@ namespace EvlaVia
                     string strCD =  DateTime.Now.Millisecond.ToString() + Path.GetFileName(Request.Files[0].FileName);
                     string strFile = Request.Files[0].FileName;
 
-                    Request.Files[0].SaveAs(Server.MapPath(string.Format("{0}\\{1}\\{2}", HttpContext.Current.Request.ApplicationPath, "Upload", strCD)));
+                    Request.Files[0].SaveAs(Server.MapPath("~/Upload/" + strCD));
                    
                     clsSQLDBOperation objDBOpration = new clsSQLDBOperation(Common.GetConnStr());
                     objDBOpration.OpenConnection();
@@ -101,7 +101,7 @@ namespace EvlaVia
                     int? nPageCount = 0;
                     if (Common.CanOpenbyGDPictureViewer(Path.GetExtension(strCD)))
                     {
-                        var arrThumbnail = Common.CreateThumbnailNew(Server.MapPath(HttpContext.Current.Request.ApplicationPath + "\\Upload\\" + strCD), 170, 220, ref nPageCount, 1);
+                        var arrThumbnail = Common.CreateThumbnailNew(Server.MapPath("~/Upload/" + strCD), 170, 220, ref nPageCount, 1);
                         if (arrThumbnail != null)
                         {
                             arlColumnValue.Add(arrThumbnail);
@@ -247,7 +247,7 @@ namespace EvlaVia
 
                     //to add document
                     byte[] b = null;
-                    b = Common.GetBytesFromFile(Server.MapPath(HttpContext.Current.Request.ApplicationPath + "\\Upload\\" + strCD));                 
+                    b = Common.GetBytesFromFile(Server.MapPath("~/Upload/" + strCD));                 
 
                     arlColumnName.Add("DOCUMENT");
                     arlColumnValue.Add(b);
@@ -380,9 +380,9 @@ namespace EvlaVia
                             objDBOpration.closeConnection();
                         }
                         //if the uploaded file exists then delete it
-                        if (File.Exists(Server.MapPath(HttpContext.Current.Request.ApplicationPath + "\\Upload\\" + strCD)))
+                        if (File.Exists(Server.MapPath("~/Upload/" + strCD)))
                         {
-                            File.Delete(Server.MapPath(HttpContext.Current.Request.ApplicationPath + "\\Upload\\" + strCD));
+                            File.Delete(Server.MapPath("~/Upload/" + strCD));
                         }
                     }                
                 }

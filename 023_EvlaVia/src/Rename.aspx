@@ -1,0 +1,15 @@
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="EvlaVia.Rename" EnableEventValidation="false" %>
+<%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
+<%-- Rename: the controls its code-behind declares, in their plainest working markup, with the events it handles. --%>
+<!DOCTYPE html>
+<html xmlns="http://www.w3.org/1999/xhtml">
+<head runat="server"><title>Rename</title><link rel="stylesheet" href="css/site.css" /></head>
+<body>
+<form id="form1" runat="server">
+  <dx:ASPxLabel ID="lblRename" runat="server" />
+  <dx:ASPxTextBox ID="txtRename" runat="server" />
+  <dx:ASPxButton ID="btnOK" runat="server" OnClick="btnOK_Click" />
+  <dx:ASPxButton ID="btnCancel" runat="server" />
+</form>
+</body>
+</html>
