@@ -1,0 +1,79 @@
+using System.Collections.Generic;
+using System.Net;
+using System.Net.Http;
+using System.Text;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>The import and folder pages over HTTP (issue 23): files uploaded into a folder the way the explorer's
+    /// drag-and-drop does (UploadFile.aspx, FileUpload.ashx), then renamed (Rename.aspx) with its duplicate-name rule.</summary>
+    [Collection("site")]
+    public class PagesPart2Tests
+    {
+        readonly SiteFixture site;
+        readonly HttpClient http;
+        public PagesPart2Tests(SiteFixture site)
+        {
+            this.site = site;
+            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer() }) { Timeout = System.TimeSpan.FromMinutes(5) };
+            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
+            string page = http.GetStringAsync(site.Url + "Default.aspx").Result;
+            Post("Default.aspx", page, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
+        }
+
+        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
+
+        string Post(string page, string html, Dictionary<string, string> values)
+        {
+            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
+            return http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result;
+        }
+
+        string Upload(string page, string name, string text)
+        {
+            var form = new MultipartFormDataContent();
+            form.Add(new ByteArrayContent(Encoding.UTF8.GetBytes(text)), "file", name);
+            return http.PostAsync(site.Url + page, form).Result.Content.ReadAsStringAsync().Result.Trim();
+        }
+
+        string CabinetListing()
+        {
+            string main = http.GetStringAsync(site.Url + "Main.aspx").Result;
+            return Post("Main.aspx", main, new Dictionary<string, string> { { "__EVENTTARGET", "" }, { "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##" }, { "TreeMain", "FD00000001|0" } });
+        }
+
+        [Fact]
+        public void TwoFilesImportedIntoAFolderAreListedAndOneIsRenamed()
+        {
+            string first = Upload("UploadFile.aspx?FolderID=FD00000001", "memo.txt", "first");
+            string second = Upload("UploadFile.aspx?FolderID=FD00000001", "note.txt", "second");
+            Assert.Matches("^FL\\d{8}$", first);
+            Assert.Matches("^FL\\d{8}$", second);
+            string listing = CabinetListing();
+            Assert.Matches("<td[^>]*>memo.txt</td>", listing);
+            Assert.Matches("<td[^>]*>note.txt</td>", listing);
+
+            // the new name keeps the extension; a name taken in the folder is refused
+            string url = "Rename.aspx?FID=" + WebUtility.UrlEncode(first + "*false*memo.txt");
+            string form = http.GetStringAsync(site.Url + url).Result;
+            Post(url, form, new Dictionary<string, string> { { "txtRename", "note" }, { "btnOK", "" } });
+            Assert.Matches("<td[^>]*>memo.txt</td>", CabinetListing());
+            Post(url, form, new Dictionary<string, string> { { "txtRename", "letter" }, { "btnOK", "" } });
+            listing = CabinetListing();
+            Assert.Matches("<td[^>]*>letter.txt</td>", listing);
+            Assert.DoesNotMatch("<td[^>]*>memo.txt</td>", listing);
+        }
+
+        [Fact]
+        public void DragAndDropUploadKeepsTheFileForTheImportPage()
+        {
+            // FileUpload.ashx answers "name|saved path|guid" for each file it keeps in the site's Upload folder
+            string[] answer = Upload("FileUpload.ashx", "scan.txt", "scanned").Split('|');
+            Assert.Equal("scan.txt", answer[0]);
+            Assert.EndsWith("scan.txt", answer[1]);
+            Assert.Equal("scanned", System.IO.File.ReadAllText(answer[1]));
+        }
+    }
+}
