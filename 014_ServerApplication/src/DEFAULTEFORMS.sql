@@ -65,3 +65,10 @@ INSERT INTO USER_SETTINGS (USERID, TAGCODE, DEFAULTVALUE, CURRENTVALUE) VALUES
 ('UR0001', 'WEBSHOWDOCUMENTPREVIEW', '1', '1'), ('UR0001', 'WebDocumentPreviewWidth', '400', '400'), ('UR0001', 'WebShowProfilePanel', '0', '0'),
 ('UR0001', 'WebProfilePanelWidth', '300', '300'), ('UR0001', 'General_EnableSearchOption', '1', '1'), ('UR0001', 'Tag123', '0', '0')
 GO
+-- 023: the administrators group holds every one of the twelve folder rights (ClsSecurity.Fill_Security lists each
+-- group with its GROUPRIGHT letters when a cabinet is created).
+UPDATE GROUPMASTER SET GROUPRIGHT = 'YYYYYYYYYYYY' WHERE GROUPID = 'GR0001' AND GROUPRIGHT IS NULL
+GO
+-- 023 (NewCabinet, clsAudit): the default audit template AT00000000 with the events 015's Server Manager gives it.
+INSERT INTO AUDITTEMPLATE (AUDITTEMPID, AUDITFLG) VALUES ('AT00000000', '00000010000110111101001000000')
+GO

@@ -1628,3 +1628,12 @@ CREATE TABLE COLUMNWIDTH (
     LOGINFROM CHAR(1) NULL
 )
 GO
+-- 023 EvlaVia: a folder template's description (NewCabinet's template list).
+ALTER TABLE FOLDERTEMPLATEMASTER ADD TEMPDESCRIPTION NVARCHAR(500) NULL
+GO
+-- 023 EvlaVia (clsAudit, NewCabinet, PropertyForm) and 015: an audit template's events, one digit (0/1) per event.
+CREATE TABLE AUDITTEMPLATE (
+    AUDITTEMPID VARCHAR(10) NOT NULL PRIMARY KEY,
+    AUDITFLG VARCHAR(1000) NULL
+)
+GO

@@ -88,7 +88,7 @@
   <dx:ASPxLabel ID="lblUserEmail" runat="server" />
   <dx:ASPxTextBox ID="txtUserEmail" runat="server" />
   <dx:ASPxLabel ID="lblAlertFrequency" runat="server" />
-  <dx:ASPxComboBox ID="cbAlertFrequency" runat="server" />
+  <dx:ASPxComboBox ID="cbAlertFrequency" runat="server" Value="Daily"><Items><dx:ListEditItem Text="Daily" Value="Daily" /><dx:ListEditItem Text="Weekly" Value="Weekly" /><dx:ListEditItem Text="Monthly" Value="Monthly" /></Items></dx:ASPxComboBox>
   <dx:ASPxComboBox ID="cmbDay" runat="server" />
   <dx:ASPxComboBox ID="cmbMonth" runat="server" />
   <dx:ASPxLabel ID="lblAlertAt" runat="server" />

@@ -294,15 +294,15 @@ namespace EvlaVia
 
         public static bool checkEmailReminderAccess() { return Applicationright(APPRIGHT.EMAILSENDERJOBREMINDER); }
 
-        /// <summary>The empty security table (one row per right) that ClsSecurity fills from the database.</summary>
+        /// <summary>The empty security table that ClsSecurity, NewCabinet and FlagEntry fill: a row per user or group
+        /// (GUID, USER) with its twelve rights as "Y"/"N", one column per RIGHT in the order of SECURITYTEMPLATE.URIGHTS.</summary>
         public static DataTable MakeSecurityTable()
         {
             var dt = new DataTable("RIGHTS");
-            dt.Columns.Add("RIGHTID", typeof(int));
-            dt.Columns.Add("RIGHTNAME", typeof(string));
-            dt.Columns.Add("ALLOW", typeof(bool));
+            dt.Columns.Add("GUID", typeof(string));
+            dt.Columns.Add("USER", typeof(string));
             foreach (RIGHT r in Enum.GetValues(typeof(RIGHT)))
-                if (RightId(r) > 0) dt.Rows.Add(RightId(r), r.ToString(), false);
+                dt.Columns.Add(r.ToString(), typeof(string));
             return dt;
         }
         #endregion
