@@ -6,6 +6,7 @@
 <head runat="server"><title>Rename</title><link rel="stylesheet" href="css/site.css" /></head>
 <body>
 <form id="form1" runat="server">
+  <asp:ScriptManager ID="ScriptManager1" runat="server" />
   <dx:ASPxLabel ID="lblRename" runat="server" />
   <dx:ASPxTextBox ID="txtRename" runat="server" />
   <dx:ASPxButton ID="btnOK" runat="server" OnClick="btnOK_Click" />

@@ -8,7 +8,7 @@ using Xunit;
 namespace EvlaVia.Tests
 {
     /// <summary>The import and folder pages over HTTP (issue 23): files uploaded into a folder the way the explorer's
-    /// drag-and-drop does (UploadFile.aspx, FileUpload.ashx), then renamed (Rename.aspx) with its duplicate-name rule.</summary>
+    /// drag-and-drop does (UploadFile.aspx, FileUpload.ashx), then renamed (Rename.aspx) with its duplicate-name rule; a cabinet created (NewCabinet.aspx) and renamed.</summary>
     [Collection("site")]
     public class PagesPart2Tests
     {
@@ -58,12 +58,45 @@ namespace EvlaVia.Tests
             // the new name keeps the extension; a name taken in the folder is refused
             string url = "Rename.aspx?FID=" + WebUtility.UrlEncode(first + "*false*memo.txt");
             string form = http.GetStringAsync(site.Url + url).Result;
-            Post(url, form, new Dictionary<string, string> { { "txtRename", "note" }, { "btnOK", "" } });
+            Assert.Contains("already exists in this folder.", Post(url, form, new Dictionary<string, string> { { "txtRename", "note" }, { "btnOK", "" } }));
             Assert.Matches("<td[^>]*>memo.txt</td>", CabinetListing());
             Post(url, form, new Dictionary<string, string> { { "txtRename", "letter" }, { "btnOK", "" } });
             listing = CabinetListing();
             Assert.Matches("<td[^>]*>letter.txt</td>", listing);
             Assert.DoesNotMatch("<td[^>]*>memo.txt</td>", listing);
+        }
+
+        string RootListing()
+        {
+            string main = http.GetStringAsync(site.Url + "Main.aspx").Result;
+            return Post("Main.aspx", main, new Dictionary<string, string> { { "__EVENTTARGET", "" }, { "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##" }, { "TreeMain", "0" } });
+        }
+
+        string NewCabinet(string name)
+        {
+            // the values the page's own script sets before it posts "Finish": the icon and the two settings checks
+            string form = http.GetStringAsync(site.Url + "NewCabinet.aspx").Result;
+            return Post("NewCabinet.aspx", form, new Dictionary<string, string> { { "txtCabName", name }, { "txtCabDesc", name },
+                { "cabinetIcon", "1" }, { "blnAuditSettingCheck", "0" }, { "blnEmailAlertSettingCheck", "0" }, { "cbAlertFrequency", "Daily" },
+                { "__EVENTTARGET", "" }, { "__EVENTARGUMENT", "Finish" } });
+        }
+
+        [Fact]
+        public void ACabinetIsCreatedListedAndRenamedAndItsNameIsNotTakenTwice()
+        {
+            NewCabinet("Invoices");
+            Match cabinet = Regex.Match(RootListing(), "data-key=\"(FD\\d{8})\"><a[^>]*>Invoices</a>");
+            Assert.True(cabinet.Success);
+            string id = cabinet.Groups[1].Value;
+
+            // a second cabinet of the same name is refused with the page's message
+            Assert.Contains("already exists.", NewCabinet("invoices"));
+            Assert.Single(Regex.Matches(RootListing(), ">[Ii]nvoices</a>"));
+
+            string url = "Rename.aspx?FID=" + WebUtility.UrlEncode(id + "*false*Invoices");
+            string form = http.GetStringAsync(site.Url + url).Result;
+            Post(url, form, new Dictionary<string, string> { { "txtRename", "Bills" }, { "btnOK", "" } });
+            Assert.Matches("data-key=\"" + id + "\"><a[^>]*>Bills</a>", RootListing());
         }
 
         [Fact]
