@@ -127,6 +127,7 @@ namespace DevExpress.Web
         internal readonly HashSet<int> rows = new HashSet<int>();
         internal GridViewSelection(ASPxGridView g) { grid = g; }
         public void SelectRow(int visibleIndex) { rows.Add(visibleIndex); }
+        public void SelectRowByKey(object keyValue) { int i = grid.FindVisibleIndexByKeyValue(keyValue); if (i >= 0) SelectRow(i); }
         public void UnselectRow(int visibleIndex) { rows.Remove(visibleIndex); }
         public void SetSelection(int visibleIndex, bool selected) { if (selected) SelectRow(visibleIndex); else UnselectRow(visibleIndex); }
         public void SelectAll() { for (int i = 0; i < grid.VisibleRowCount; i++) rows.Add(i); }

@@ -137,5 +137,51 @@ namespace EvlaVia
         {
             return Query("SELECT TEMPLATEID, TEMPNAME, TEMPDESC AS DESCRIPTION FROM TEMPLATEMASTER WHERE TEMPTYPE = 'PR' AND TEMPLATEID = @p0", templateId);
         }
+
+        /// <summary>The indexes of profile PROFILEID (rows as BlankProfilePropertiesTable gives them, each with its
+        /// default value as the value), their pick-list values (PID, PROPERTYID, PROPERTYVALUE) and the profile's
+        /// mappings of file name, description and notes (PROFILEPROPMAPPING), in that order. ParentID and
+        /// blnFolder (the folder the item goes in) do not change the lists.</summary>
+        public DataTable[] GetProfilePropertiesDBValues(string PROFILEID, string ParentID = "", bool blnFolder = false)
+        {
+            DataTable props = BlankProfilePropertiesTable();
+            DataTable rows = Query("SELECT PP.PROFILEID, P.PROPERTYNAME, P.PROPERTYDESC, P.PROPERTYID, PP.DEFAULTVALUE, P.DATATYPE, PP.REQUIREDFIELD, " +
+                "PF.ISEXTERNAL, PF.ISLIVE, P.UNIQUEVAL, P.MASKID, P.DYNAMIC_TAGS, P.LOCKED, P.INHERITED, P.PROPERTYFLAG " +
+                "FROM PROFILEPROPERTIES PP INNER JOIN PROPERTIES P ON P.PROPERTYID = PP.PROPERTYID INNER JOIN PROFILE PF ON PF.PROFILEID = PP.PROFILEID " +
+                "WHERE PP.PROFILEID = @p0 ORDER BY PP.ORDERNO, PP.SEQUENCE", PROFILEID);
+            short key = 0;
+            foreach (DataRow r in rows.Rows)
+                props.Rows.Add(r["PROFILEID"], r["PROPERTYNAME"], r["PROPERTYDESC"], r["PROPERTYID"], r["DEFAULTVALUE"], r["DATATYPE"],
+                    Convert.ToBoolean(r["REQUIREDFIELD"]).ToString(), r["DEFAULTVALUE"], key++, r["ISEXTERNAL"], r["ISLIVE"], false, r["UNIQUEVAL"],
+                    r["MASKID"], null, null, null, null, r["DYNAMIC_TAGS"], r["LOCKED"], r["INHERITED"], r["PROPERTYFLAG"]);
+            DataTable values = Query("SELECT ISNULL(V.PID, 0) AS PID, V.PROPERTYID, V.PROPERTYVALUE FROM PROPERTYVALUE V " +
+                "INNER JOIN PROFILEPROPERTIES PP ON PP.PROPERTYID = V.PROPERTYID WHERE PP.PROFILEID = @p0 ORDER BY V.PID", PROFILEID);
+            DataTable map = Query("SELECT MAPID, PROFILEID, MAPPEDTO, FORMAT, LOCKED, FORMATNAME FROM PROFILEPROPMAPPING WHERE PROFILEID = @p0", PROFILEID);
+            return new[] { props, values, map };
+        }
+
+        /// <summary>As GetProfilePropertiesDBValues for the profile of file or folder FileFolderID, each index holding
+        /// the item's own value (FILEPROPERTIES).</summary>
+        public DataTable[] GetFileFolderProfilePropertiesDBValues(string FileFolderID)
+        {
+            DataTable[] dt = GetProfilePropertiesDBValues(GetFileFolderProfileID(FileFolderID));
+            DataTable own = Query("SELECT PROPERTYID, PROPERTYVALUE FROM FILEPROPERTIES WHERE FILEID = @p0", FileFolderID);
+            foreach (DataRow r in dt[0].Rows)
+            {
+                DataRow[] v = own.Select("PROPERTYID = '" + r["PROPERTYID"].ToString().Replace("'", "''") + "'");
+                if (v.Length > 0) r["PROPERTYVALUE"] = v[0]["PROPERTYVALUE"];
+            }
+            return dt;
+        }
+
+        /// <summary>Whether the user may type the name, description and notes: not when the profile maps a locked
+        /// value onto them (mappings FLNAME, FLDESC, FLNOTE).</summary>
+        public void setLocked_filenamedescnote(ref bool nameflag, ref bool descriptionflag, ref bool notesflag, DataTable dtProfPropMap)
+        {
+            Func<string, bool> open = to => dtProfPropMap == null || !dtProfPropMap.Select("MAPPEDTO = '" + to + "'").Any(r => Convert.ToBoolean(r["LOCKED"]));
+            nameflag = open("FLNAME");
+            descriptionflag = open("FLDESC");
+            notesflag = open("FLNOTE");
+        }
     }
 }
