@@ -1,6 +1,5 @@
 -- Functions of the Melranex database. Run by setup (setupStatus.vb) after DVSBTABLE.sql.
 USE [DVSB]
-
 GO
 -- ==== 001 JalraVex ====
 
@@ -18,7 +17,6 @@ BEGIN
         SET @RESULT = 1
     RETURN @RESULT
 END
-
 GO
 -- 1 when the file or folder carries a flag.
 CREATE FUNCTION DBO.ISFLAGEXIST (@FFID VARCHAR(10))
@@ -32,7 +30,6 @@ BEGIN
         SET @RESULT = 1
     RETURN @RESULT
 END
-
 GO
 -- 1 when the flag on the file or folder asks for a new version when it is assigned.
 CREATE FUNCTION DBO.ISFLAGMAINTAINVERSION (@FFID VARCHAR(10))
@@ -47,7 +44,6 @@ BEGIN
         SET @RESULT = 1
     RETURN @RESULT
 END
-
 GO
 -- The names of a comma-separated list of user, group, file and folder IDs, comma-separated in
 -- the same order; an ID with no name keeps its place as an empty entry.
@@ -88,7 +84,6 @@ BEGIN
     END
     RETURN @RESULT
 END
-
 GO
 -- The IDs of the files of a signature request, in order, comma-separated.
 CREATE FUNCTION DBO.SIGNREQUEST_FILEIDS (@TOKENID NVARCHAR(255))
@@ -108,7 +103,6 @@ BEGIN
     END
     RETURN @RESULT
 END
-
 GO
 -- The path of a folder from the top of the vault, as \Bills\2024; '' for the top.
 CREATE FUNCTION DBO.FOLDERPATH (@FOLDERID VARCHAR(10))
@@ -134,7 +128,6 @@ BEGIN
     END
     RETURN @RESULT
 END
-
 GO
 -- ==== 055 OpenVault ====
 
@@ -169,7 +162,6 @@ BEGIN
     IF @IDS IS NULL RETURN NULL
     RETURN @IDS + '>' + @NAMES
 END
-
 GO
 -- The name path part of ABSOLUTENAMEPATH ('Cabinet\Folder').
 CREATE FUNCTION DBO.NAMEPATH (@ID VARCHAR(10), @STATE CHAR(1))
@@ -181,7 +173,6 @@ BEGIN
     IF @P IS NULL RETURN NULL
     RETURN SUBSTRING(@P, CHARINDEX('>', @P) + 1, LEN(@P))
 END
-
 GO
 -- 'T' when the file or folder exists and is not deleted, else 'F'.
 CREATE FUNCTION DBO.ISFILEFOLDEREXIST (@ID VARCHAR(10))
@@ -192,7 +183,6 @@ BEGIN
     IF EXISTS (SELECT 1 FROM CONTAINER WHERE FILEID = @ID AND FILEDELETEFLAG = 'N') RETURN 'T'
     RETURN 'F'
 END
-
 GO
 -- ==== 056 ProfileProperty ====
 
@@ -234,7 +224,6 @@ BEGIN
     END
     RETURN
 END
-
 GO
 -- ==== 031 dvWFTransitionActions ====
 
@@ -272,7 +261,6 @@ BEGIN
     END
     RETURN @RESULT
 END
-
 GO
 -- The data types (TEXT, NUMERIC, DATE, USERGROUP ...) of the comma-separated index ids, paired as above.
 CREATE FUNCTION DBO.WF_GETINDEXTYPELIST (@IDS NVARCHAR(MAX))
@@ -307,7 +295,6 @@ BEGIN
     END
     RETURN @RESULT
 END
-
 GO
 -- The name paths ('Cabinet\Folder\File') of the comma-separated document ids of a relate-to action, joined by
 -- @SEP; 'FALSE' for one that is deleted or gone; '-1' when no id is given.
@@ -346,7 +333,6 @@ BEGIN
     END
     RETURN @RESULT
 END
-
 GO
 -- ==== 032 dvWFHistory ====
 
@@ -358,7 +344,6 @@ BEGIN
     IF @PATH IS NULL RETURN NULL
     RETURN REVERSE(LEFT(REVERSE(@PATH), CHARINDEX('\', REVERSE(@PATH) + '\') - 1))
 END
-
 GO
 -- The ID paths (ABSOLUTENAMEPATH's 'FD..\FD..\FL..' part) of a comma-separated list of file IDs, comma-separated,
 -- so that a folder's ID is found in the list of every run on a document below it.
@@ -393,7 +378,6 @@ BEGIN
     END
     RETURN @RESULT
 END
-
 GO
 -- ==== 035 EmailLog ====
 
@@ -428,7 +412,6 @@ BEGIN
     END
     RETURN @RESULT
 END
-
 GO
 -- ==== 016 dvUserDefaults (through 024 dvAttachment.GetUserIDs; also 023) ====
 
@@ -472,7 +455,6 @@ BEGIN
     END
     RETURN @RESULT
 END
-
 GO
 -- ==== 030 dvDocID (also 023 dvDocIDEdit) ====
 
@@ -481,7 +463,6 @@ CREATE FUNCTION DOCID_GETCURRENTPOSITION (@FID VARCHAR(10))
 RETURNS TABLE
 AS
 RETURN (SELECT CURRENTPOSITION AS S FROM DOCIDSETTINGS WHERE CABINETID = @FID AND CURRENTPOSITION IS NOT NULL)
-
 GO
 -- The extension of a file name, after its last '.' ('' without one): 042 picks its PDFs and TIFFs by it, 014's
 -- report counts files by it. The callers pass 0 as @MODE.
@@ -500,7 +481,6 @@ BEGIN
     IF @I = 0 RETURN ''
     RETURN SUBSTRING(@FILENAME, @I + 1, LEN(@FILENAME))
 END
-
 GO
 -- ==== clsFileStream (004; 005, 022, 025, 038) and the downloads of 002, 009, 040, 042, 052 ====
 
@@ -513,7 +493,6 @@ BEGIN
     IF @INIT = '1' RETURN ISNULL((SELECT DATALENGTH(DOCUMENT) FROM FILEVERSION WHERE FILEID = @FID), 0)
     RETURN ISNULL((SELECT DATALENGTH(DOCUMENT) FROM CONTAINER WHERE FILEID = @FID AND @INIT = '0'), 0)
 END
-
 GO
 -- 1 when the user is in the administrators' group (GR0001), for the client's session start (009).
 CREATE FUNCTION DBO.ISADMINUSER (@UID CHAR(6))
@@ -523,7 +502,6 @@ BEGIN
     IF EXISTS (SELECT 1 FROM USERGROUP WHERE GROUPID = 'GR0001' AND USERID = @UID) RETURN 1
     RETURN 0
 END
-
 GO
 -- A file name not yet used in the folder: the name itself, else 'name (n).ext' with the smallest free n.
 CREATE FUNCTION DBO.FILEMAXNAME (@FNAME NVARCHAR(255), @FID VARCHAR(10))
@@ -551,7 +529,6 @@ BEGIN
     END
     RETURN @NAME
 END
-
 GO
 -- ==== 023 EvlaVia (Main: the workflow report menus) ====
 
@@ -564,7 +541,6 @@ BEGIN
         RETURN 1
     RETURN 0
 END
-
 GO
 -- 1 when the user laid out the grid's columns for the folder (FOLDERSETTING rows other than the sort order
 -- 'SO0000'), else 0 (023 ClsGrid).
@@ -576,5 +552,4 @@ BEGIN
         RETURN 1
     RETURN 0
 END
-
 GO
