@@ -520,6 +520,9 @@ RETURNS BIT
 AS
 BEGIN
     IF EXISTS (SELECT 1 FROM USERGROUP WHERE GROUPID = 'GR0001' AND USERID = @UID) RETURN 1
+    RETURN 0
+END
+GO
 
 -- ==== 023 EvlaVia (Main: the workflow report menus) ====
 
@@ -559,6 +562,8 @@ BEGIN
         SET @N = @N + 1
     END
     RETURN @NAME
+END
+GO
 -- 1 when the user laid out the grid's columns for the folder (FOLDERSETTING rows other than the sort order
 -- 'SO0000'), else 0 (023 ClsGrid).
 CREATE FUNCTION DBO.ISCUSTOMISECOLUMN (@FOLDERID VARCHAR(10), @USERID CHAR(6))
