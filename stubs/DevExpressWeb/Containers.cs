@@ -9,6 +9,7 @@ using System.Web.UI.WebControls;
 
 namespace DevExpress.Web
 {
+    [ParseChildren(false), PersistChildren(true)]   // the controls written inside a panel in markup are its children
     public class ASPxPanelBase : ASPxWebControl
     {
         public ASPxPanelBase() : base(HtmlTextWriterTag.Div) { }

@@ -65,7 +65,7 @@ namespace DevExpress.Web
     }
     public delegate void MenuItemEventHandler(object source, MenuItemEventArgs e);
 
-    public class ASPxMenuBase : ASPxWebControl, IPostBackEventHandler
+    public class ASPxMenuBase : ASPxWebControl, IPostBackEventHandler, INamingContainer   // its item templates' controls are named under it
     {
         public ASPxMenuBase() : base(HtmlTextWriterTag.Div) { }
         public MenuItemCollection Items { get; } = new MenuItemCollection();

@@ -1,0 +1,53 @@
+using System.Collections.Generic;
+using System.Net;
+using System.Net.Http;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>The site's administration, shared-link, workflow, signature-request and e-form pages over HTTP.</summary>
+    [Collection("site")]
+    public class PagesPart3Tests
+    {
+        readonly SiteFixture site;
+        readonly HttpClient http;
+        public PagesPart3Tests(SiteFixture site)
+        {
+            this.site = site;
+            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer(), AllowAutoRedirect = false }) { Timeout = System.TimeSpan.FromMinutes(5) };
+            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
+        }
+
+        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
+
+        string Post(string page, string html, Dictionary<string, string> values)
+        {
+            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
+            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
+            return WebUtility.HtmlDecode(http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result);
+        }
+
+        void LoginAdmin()
+        {
+            string page = http.GetStringAsync(site.Url + "Default.aspx").Result;
+            Post("Default.aspx", page, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
+        }
+
+        [Fact]
+        public void AdminAddsAGroupAndASecondOfTheSameNameIsRefused()
+        {
+            LoginAdmin();
+            const string page = "NewGroup.aspx?ACTIONTYPE=1&GROUPID=0";
+            string form = http.GetStringAsync(site.Url + page).Result;
+            var values = new Dictionary<string, string> { { "__EVENTARGUMENT", "SAVE" }, { "txtName", "Auditors" }, { "txtDesc", "Reads the books" }, { "mnuDefaultSecurity$ITC0$chkGroup0", "mnuDefaultSecurity$ITC0$chkGroup0" } };
+            string saved = Post(page, form, new Dictionary<string, string>(values));
+            Assert.Contains("parent.RefreshGrid_Group()", saved);
+            // the same name again: the page's rule refuses it with its message
+            Assert.Contains("A group with this name already exists.", Post(page, form, new Dictionary<string, string>(values)));
+            // no name, or no right ticked: refused
+            values["txtName"] = "";
+            Assert.Contains("Please enter the group name.", Post(page, form, new Dictionary<string, string>(values)));
+        }
+    }
+}
