@@ -78,6 +78,18 @@ namespace DevExpress.Web.ASPxHtmlEditor
         public HtmlEditorDialogSettings SettingsDialogs { get; } = new HtmlEditorDialogSettings();
         public List<MenuItem> ContextMenuItems { get; } = new List<MenuItem>();
         public HtmlEditorImageUploadSettings SettingsImageUpload { get; } = new HtmlEditorImageUploadSettings();
+        /// <summary>The document as the editor's content: HTML as it is, plain text encoded; other formats are not converted here.</summary>
+        public void Import(HtmlEditorImportFormat format, System.IO.Stream stream, bool convertToHtml)
+        {
+            string text = new System.IO.StreamReader(stream).ReadToEnd();
+            Html = format == HtmlEditorImportFormat.Html ? text : format == HtmlEditorImportFormat.Txt ? System.Web.HttpUtility.HtmlEncode(text) : "";
+        }
+        public void Import(string filePath, string contentFolder)
+        {
+            string ext = System.IO.Path.GetExtension(filePath).ToLowerInvariant();
+            using (var s = System.IO.File.OpenRead(filePath))
+                Import(ext == ".htm" || ext == ".html" ? HtmlEditorImportFormat.Html : ext == ".txt" ? HtmlEditorImportFormat.Txt : HtmlEditorImportFormat.Rtf, s, true);
+        }
     }
 }
 

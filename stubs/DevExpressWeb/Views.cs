@@ -50,6 +50,11 @@ namespace DevExpress.Web
         public void WriteXlsxToResponse() { Write(".xlsx", "application/vnd.openxmlformats-officedocument.spreadsheetml.sheet", Html()); }
         public void WritePdfToResponse() { Write(".pdf", "application/pdf", Html()); }
         public void WriteRtfToResponse() { Write(".rtf", "application/rtf", Html()); }
+        public void WriteCsvToResponse(string fileName) { FileName = fileName; WriteCsvToResponse(); }
+        public void WriteXlsToResponse(string fileName) { FileName = fileName; WriteXlsToResponse(); }
+        public void WriteXlsxToResponse(string fileName) { FileName = fileName; WriteXlsxToResponse(); }
+        public void WritePdfToResponse(string fileName) { FileName = fileName; WritePdfToResponse(); }
+        public void WriteRtfToResponse(string fileName) { FileName = fileName; WriteRtfToResponse(); }
     }
 
     /// <summary>A drop-down whose list is a grid: the value is the key of the chosen row.</summary>

@@ -412,7 +412,7 @@ namespace EvlaVia
                 if (objSharedLink.WATERMARKPDF)
                 {
                     chkWatermarkPDF.Checked = true;
-                    txtWatermarkpdf.Text = Convert_PropID_NAME(objSharedLink.WATERMARKids);
+                    txtWatermarkpdf.Text = Convert_PropID_NAME(objSharedLink.WATERMARKID);
                     txtWatermarkpdf.ClientEnabled = true;
                 }
                 else
@@ -765,12 +765,12 @@ namespace EvlaVia
                 {
                     string id = Convert_Propname_ID(txtWatermarkpdf.Text.Trim());
                     ((JalraVex.MelranexSharedLink.ShareLink)Session["OBJSL"]).WATERMARKPDF = true;
-                    ((JalraVex.MelranexSharedLink.ShareLink)Session["OBJSL"]).WATERMARKids = id;
+                    ((JalraVex.MelranexSharedLink.ShareLink)Session["OBJSL"]).WATERMARKID = id;
                 }
                 else
                 {
                     ((JalraVex.MelranexSharedLink.ShareLink)Session["OBJSL"]).WATERMARKPDF = false;
-                    ((JalraVex.MelranexSharedLink.ShareLink)Session["OBJSL"]).WATERMARKids = "";
+                    ((JalraVex.MelranexSharedLink.ShareLink)Session["OBJSL"]).WATERMARKID = "";
 
                 }
 
@@ -784,13 +784,13 @@ namespace EvlaVia
                 switch (Request["MODE"].ToString())
                 {
                     case "N":
-                        hasHistorySaved = ((JalraVex.MelranexSharedLink.ShareLink)Session["OBJSL"]).SaveSharedLink(JalraVex.SharedSaveMode.A, ref objSL);
+                        hasHistorySaved = ((JalraVex.MelranexSharedLink.ShareLink)Session["OBJSL"]).SaveSharedLink(JalraVex.SharedSaveMode.Insert, ref objSL);
                         break;
                     case "E":
-                        hasHistorySaved = ((JalraVex.MelranexSharedLink.ShareLink)Session["OBJSL"]).SaveSharedLink(JalraVex.SharedSaveMode.E, ref objSL);
+                        hasHistorySaved = ((JalraVex.MelranexSharedLink.ShareLink)Session["OBJSL"]).SaveSharedLink(JalraVex.SharedSaveMode.Update, ref objSL);
                         break;
                     case "R":
-                        hasHistorySaved = ((JalraVex.MelranexSharedLink.ShareLink)Session["OBJSL"]).SaveSharedLink(JalraVex.SharedSaveMode.RS, ref objSL);
+                        hasHistorySaved = ((JalraVex.MelranexSharedLink.ShareLink)Session["OBJSL"]).SaveSharedLink(JalraVex.SharedSaveMode.Resend, ref objSL);
                         break;
                 }
                  if (hasHistorySaved)

@@ -434,7 +434,7 @@ namespace EvlaVia
             try
             {
                 string ZipfileName = string.Empty;
-                ZipfileName = EvlaVia.Resources.Resource.App_Download + "_" + DateTime.Today.ToShortDateString().Replace("/", "_");
+                ZipfileName = Resources.Resource.App_Download + "_" + DateTime.Today.ToShortDateString().Replace("/", "_");
 
 
 
@@ -497,7 +497,7 @@ namespace EvlaVia
                 }
                 if (strm.Length == 0)
                 {
-                    Common.ShowMessage(EvlaVia.Resources.Resource.App_MessageTitle, EvlaVia.Resources.messages.A367);
+                    Common.ShowMessage(Resources.Resource.App_MessageTitle, Resources.messages.A367);
                     return;
                 }
                 strm.Finish();
@@ -714,16 +714,16 @@ namespace EvlaVia
                             switch (Path.GetExtension(strSpliter[1]).ToUpper(Common.getculture()))
                             {
                                 case ".XLS":
-                                    xlsviewer1.LoadXLSData(FilesStreamClass.FileMemoryStream, DevExpress.Spreadsheet.DocumentFormat.Xls);
+                                    xlsviewer1.LoadXLSData(strSpliter[0], FilesStreamClass.FileMemoryStream, DevExpress.Spreadsheet.DocumentFormat.Xls);
                                     break;
                                 case ".XLSX":
-                                    xlsviewer1.LoadXLSData(FilesStreamClass.FileMemoryStream, DevExpress.Spreadsheet.DocumentFormat.OpenXml);
+                                    xlsviewer1.LoadXLSData(strSpliter[0], FilesStreamClass.FileMemoryStream, DevExpress.Spreadsheet.DocumentFormat.OpenXml);
                                     break;
                                 case ".XLSM":
-                                    xlsviewer1.LoadXLSData(FilesStreamClass.FileMemoryStream, DevExpress.Spreadsheet.DocumentFormat.Xlsm);
+                                    xlsviewer1.LoadXLSData(strSpliter[0], FilesStreamClass.FileMemoryStream, DevExpress.Spreadsheet.DocumentFormat.Xlsm);
                                     break;
                                 case ".CSV":
-                                    xlsviewer1.LoadXLSData(FilesStreamClass.FileMemoryStream, DevExpress.Spreadsheet.DocumentFormat.Csv);
+                                    xlsviewer1.LoadXLSData(strSpliter[0], FilesStreamClass.FileMemoryStream, DevExpress.Spreadsheet.DocumentFormat.Csv);
                                     break;
                             }
 

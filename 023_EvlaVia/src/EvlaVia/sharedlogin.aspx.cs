@@ -17,7 +17,7 @@ namespace EvlaVia
                 if (!IsPostBack)
                 {
 
-                    ShareLink sh = new ShareLink(Request.QueryString["tokenid"]);
+                    JalraVex.MelranexSharedLink.ShareLink sh = new JalraVex.MelranexSharedLink.ShareLink(Request.QueryString["tokenid"]);
                     Session[Request.QueryString["tokenid"]] = sh;
 
                     if (sh.TOKENID == null)
@@ -109,7 +109,7 @@ newUrl + "'; </script>");
         {
             try
             {
-                ShareLink sh = System.Web.HttpContext.Current.Session[tokenid] as ShareLink;
+                JalraVex.MelranexSharedLink.ShareLink sh = System.Web.HttpContext.Current.Session[tokenid] as JalraVex.MelranexSharedLink.ShareLink;
                 if (sh == null)
                 {
                     return "F";
@@ -147,7 +147,7 @@ newUrl + "'; </script>");
             {
                 string requirement = "";
 
-                if (((ShareLink)System.Web.HttpContext.Current.Session[tokenid]).REQUIRERECIPIENT)
+                if (((JalraVex.MelranexSharedLink.ShareLink)System.Web.HttpContext.Current.Session[tokenid]).REQUIRERECIPIENT)
                 {
                     requirement = "T";
                 }
@@ -156,7 +156,7 @@ newUrl + "'; </script>");
                     requirement = "F";
                 }
 
-                if (((ShareLink)System.Web.HttpContext.Current.Session[tokenid]).REQUIREPASSWORD)
+                if (((JalraVex.MelranexSharedLink.ShareLink)System.Web.HttpContext.Current.Session[tokenid]).REQUIREPASSWORD)
                 {
                     requirement += "T";
                 }
@@ -195,12 +195,12 @@ newUrl + "'; </script>");
                 }
 
 
-                if (((ShareLink)System.Web.HttpContext.Current.Session[tokenid]).PASSWORD != ModMain.EncryptString(pwd, "ENCRYPTION_KEY_PLACEHOLDER"))
+                if (((JalraVex.MelranexSharedLink.ShareLink)System.Web.HttpContext.Current.Session[tokenid]).PASSWORD != ModMain.EncryptString(pwd, "ENCRYPTION_KEY_PLACEHOLDER"))
                 {
                     return Resources.messages.A211;
                 }
 
-                if (!((ShareLink)System.Web.HttpContext.Current.Session[tokenid]).REQUIRERECIPIENT)
+                if (!((JalraVex.MelranexSharedLink.ShareLink)System.Web.HttpContext.Current.Session[tokenid]).REQUIRERECIPIENT)
                 {
                     System.Web.HttpContext.Current.Session["@@" + tokenid] = "Y";
                 }
@@ -208,7 +208,7 @@ newUrl + "'; </script>");
                 if (remember)
                 {
 
-                    HttpCookie cookie = new HttpCookie(((ShareLink)HttpContext.Current.Session[tokenid]).TOKENID);
+                    HttpCookie cookie = new HttpCookie(((JalraVex.MelranexSharedLink.ShareLink)HttpContext.Current.Session[tokenid]).TOKENID);
                     cookie.Values["PWD"] = ModMain.EncryptString(pwd, "ENCRYPTION_KEY_PLACEHOLDER");
                     cookie.Expires = DateTime.Now.AddYears(1);
                     HttpContext.Current.Response.Cookies.Add(cookie);
@@ -253,9 +253,9 @@ newUrl + "'; </script>");
 
 
 
-                ((ShareLink)System.Web.HttpContext.Current.Session[tokenid]).UpdateRecipient(Email, Ename, CompName);
+                ((JalraVex.MelranexSharedLink.ShareLink)System.Web.HttpContext.Current.Session[tokenid]).UpdateRecipient(Email, Ename, CompName);
 
-                if (!((ShareLink)System.Web.HttpContext.Current.Session[tokenid]).REQUIREPASSWORD)
+                if (!((JalraVex.MelranexSharedLink.ShareLink)System.Web.HttpContext.Current.Session[tokenid]).REQUIREPASSWORD)
                 {
                     System.Web.HttpContext.Current.Session["@@" + tokenid] = "Y";
                 }
@@ -318,14 +318,14 @@ newUrl + "'; </script>");
                 }
 
 
-                if (((ShareLink)System.Web.HttpContext.Current.Session[tokenid]).PASSWORD != ModMain.EncryptString(pwd, "ENCRYPTION_KEY_PLACEHOLDER"))
+                if (((JalraVex.MelranexSharedLink.ShareLink)System.Web.HttpContext.Current.Session[tokenid]).PASSWORD != ModMain.EncryptString(pwd, "ENCRYPTION_KEY_PLACEHOLDER"))
                 {
                     return Resources.messages.A211;
                 }
 
 
 
-                ((ShareLink)System.Web.HttpContext.Current.Session[tokenid]).UpdateRecipient(Email, Ename, CompName);
+                ((JalraVex.MelranexSharedLink.ShareLink)System.Web.HttpContext.Current.Session[tokenid]).UpdateRecipient(Email, Ename, CompName);
 
                 System.Web.HttpContext.Current.Session["@@" + tokenid] = "Y";
 
@@ -333,7 +333,7 @@ newUrl + "'; </script>");
                 if (remember)
                 {
 
-                    HttpCookie cookie = new HttpCookie(((ShareLink)HttpContext.Current.Session[tokenid]).TOKENID);
+                    HttpCookie cookie = new HttpCookie(((JalraVex.MelranexSharedLink.ShareLink)HttpContext.Current.Session[tokenid]).TOKENID);
                     cookie.Values["PWD"] = ModMain.EncryptString(pwd, "ENCRYPTION_KEY_PLACEHOLDER");
                     cookie.Expires = DateTime.Now.AddYears(1);
                     HttpContext.Current.Response.Cookies.Add(cookie);
