@@ -575,3 +575,14 @@ BEGIN
     RETURN 0
 END
 GO
+-- 023 EvlaVia: a new token of a shared link, request link or signature request (CreateSharedLink, createreqlink,
+-- CreateSignRequest): 32 hexadecimal digits of a new GUID, through a view (a function may not call NEWID itself).
+CREATE VIEW SHARE_NEWID AS SELECT NEWID() AS ID
+GO
+CREATE FUNCTION DBO.SHARE_GETTOKENID ()
+RETURNS NVARCHAR(255)
+AS
+BEGIN
+    RETURN (SELECT REPLACE(CONVERT(VARCHAR(36), ID), '-', '') FROM SHARE_NEWID)
+END
+GO

@@ -49,5 +49,25 @@ namespace EvlaVia.Tests
             values["txtName"] = "";
             Assert.Contains("Please enter the group name.", Post(page, form, new Dictionary<string, string>(values)));
         }
+        [Fact]
+        public void AUserSharesAFileAndTheLinkOpensWithoutLoggingIn()
+        {
+            LoginAdmin();
+            http.GetStringAsync(site.Url + "Main.aspx").Wait();   // the explorer opens the shared-link library's connection
+            const string page = "CreateSharedLink.aspx?MODE=N&FFID=FL00000001";
+            string form = http.GetStringAsync(site.Url + page).Result;
+            Assert.Contains(">offer.txt<", form);
+            string token = Regex.Match(form, "name=\"hdnTokenID\" value=\"([0-9A-F]{32})\"").Groups[1].Value;
+            Assert.NotEqual("", token);
+            string saved = Post(page, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SHARE##" }, { "hdnTokenID", token }, { "txtSubject", "Offer" }, { "tknEmail", "someone@example.org" } });
+            Assert.Contains("CloseSharedWindow();", saved.Replace("parent.CloseSharedWindow();", ""));
+            // a stranger opens the link: no login page, the link's entry page
+            var stranger = new HttpClient(new HttpClientHandler { AllowAutoRedirect = false });
+            HttpResponseMessage r = stranger.GetAsync(site.Url + "sharedlogin.aspx?tokenid=" + token).Result;
+            Assert.Equal(HttpStatusCode.OK, r.StatusCode);
+            Assert.Contains("id=\"btnLogin\"", r.Content.ReadAsStringAsync().Result);
+            // an unknown token is sent on to the link page, which tells that the link does not exist
+            Assert.Contains("parent.location.href='sharedlink.aspx?tokenid=NOSUCHTOKEN'", stranger.GetStringAsync(site.Url + "sharedlogin.aspx?tokenid=NOSUCHTOKEN").Result);
+        }
     }
 }
