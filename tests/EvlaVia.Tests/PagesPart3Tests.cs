@@ -69,5 +69,16 @@ namespace EvlaVia.Tests
             // an unknown token is sent on to the link page, which tells that the link does not exist
             Assert.Contains("parent.location.href='sharedlink.aspx?tokenid=NOSUCHTOKEN'", stranger.GetStringAsync(site.Url + "sharedlogin.aspx?tokenid=NOSUCHTOKEN").Result);
         }
+        [Fact]
+        public void AddingAUserStopsAtTheLicenceCount()
+        {
+            // the licence's user counts come from the file server, whose stand-in refuses: no user may be added
+            LoginAdmin();
+            http.GetStringAsync(site.Url + "Main.aspx").Wait();
+            const string page = "NewUser.aspx?ACTIONTYPE=1&UserType=NormalUser";
+            string form = http.GetStringAsync(site.Url + page).Result;
+            string saved = Post(page, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SAVE" }, { "cmbAuth", "0" }, { "txtUser", "CLERK2" }, { "txtPswd", "Secret#12345" }, { "txtConPswd", "Secret#12345" }, { "txtFullName", "Clerk Two" } });
+            Assert.Contains("The licence allows no more users of this kind.", saved);
+        }
     }
 }
