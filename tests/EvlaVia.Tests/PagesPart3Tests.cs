@@ -43,6 +43,9 @@ namespace EvlaVia.Tests
             var values = new Dictionary<string, string> { { "__EVENTARGUMENT", "SAVE" }, { "txtName", "Auditors" }, { "txtDesc", "Reads the books" }, { "mnuDefaultSecurity$ITC0$chkGroup0", "mnuDefaultSecurity$ITC0$chkGroup0" } };
             string saved = Post(page, form, new Dictionary<string, string>(values));
             Assert.Contains("parent.RefreshGrid_Group()", saved);
+            // the users-and-groups page lists it on its groups tab
+            string list = http.GetStringAsync(site.Url + "Users_Groups.aspx").Result;
+            Assert.Matches("<td[^>]*>Auditors</td>", Post("Users_Groups.aspx", list, new Dictionary<string, string> { { "__EVENTARGUMENT", "FILLGROUPS" } }));
             // the same name again: the page's rule refuses it with its message
             Assert.Contains("A group with this name already exists.", Post(page, form, new Dictionary<string, string>(values)));
             // no name, or no right ticked: refused

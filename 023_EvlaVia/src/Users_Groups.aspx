@@ -1,0 +1,93 @@
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="EvlaVia.UsersGroups" %>
+<%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
+<%-- Users and groups (the administrator's page): the lists of users, Windows users, groups, external, concurrent
+     and connected users and the login settings, each filled by a post-back of __EVENTARGUMENT ("TabAllUsers",
+     "FILLGROUPS", "FILLEXTUSERS", ...; UsersGroups.Page_Load). New/Edit open NewUser.aspx and NewGroup.aspx. --%>
+<!DOCTYPE html>
+<html xmlns="http://www.w3.org/1999/xhtml">
+<head runat="server"><title>Users and groups</title><link rel="stylesheet" href="css/site.css" /></head>
+<body>
+<form id="form1" runat="server">
+  <asp:ScriptManager ID="ScriptManager1" runat="server" />
+  <dx:ASPxPopupControl ID="popupDeleteUser" runat="server" />
+  <dx:ASPxComboBox ID="cmbUsers" runat="server" />
+  <dx:ASPxButton ID="btnConfirmDelete" runat="server" AutoPostBack="false" Text="ConfirmDelete" />
+  <dx:ASPxButton ID="btnCancelDelete" runat="server" AutoPostBack="false" Text="CancelDelete" />
+  <dx:ASPxGridViewExporter ID="exporter" runat="server" />
+  <asp:UpdatePanel ID="UpdateTab" runat="server" UpdateMode="Conditional" OnUnload="UpdateTab_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxPanel ID="pnlMenu" runat="server" />
+  <dx:ASPxListBox ID="lstUG" runat="server" />
+  <dx:ASPxPanel ID="pnlTitle" runat="server" />
+  <dx:ASPxImage ID="imgTitle" runat="server" />
+  <dx:ASPxLabel ID="lblTitle" runat="server" />
+  <asp:UpdatePanel ID="UpdatePanel3" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxMenu ID="mnuExporter" runat="server" AutoPostBack="true" OnItemClick="mnuExporter_ItemClick"><Items><dx:MenuItem Name="PDF" Text="PDF" /><dx:MenuItem Name="XLS" Text="XLS" /><dx:MenuItem Name="XLSX" Text="XLSX" /><dx:MenuItem Name="RTF" Text="RTF" /><dx:MenuItem Name="CSV" Text="CSV" /></Items></dx:ASPxMenu>
+  <dx:ASPxPageControl ID="pgCtrlUG" runat="server" />
+  <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxPageControl ID="pageUsers" runat="server" />
+  <dx:ASPxGridView ID="gvAllUsers" runat="server" OnDataBinding="gvAllUsers_DataBinding" OnHtmlRowPrepared="gvAllUsers_HtmlRowPrepared" />
+  <dx:ASPxLabel ID="lblNormalUserCnt" runat="server" />
+  <dx:ASPxLabel ID="lblNormalUserCntAns" runat="server" />
+  <dx:ASPxButton ID="btnNew" runat="server" AutoPostBack="false" Text="New" />
+  <dx:ASPxButton ID="btnEdit" runat="server" AutoPostBack="false" Text="Edit" />
+  <dx:ASPxButton ID="btnDelete" runat="server" AutoPostBack="false" Text="Delete" />
+  <dx:ASPxGridView ID="gvADUsers" runat="server" OnDataBinding="gvADUsers_DataBinding" />
+  <dx:ASPxLabel ID="lblNormalADUserCnt" runat="server" />
+  <dx:ASPxLabel ID="lblNormalADUserCntAns" runat="server" />
+  <dx:ASPxButton ID="btnAdd" runat="server" AutoPostBack="false" Text="Add" />
+  <asp:UpdatePanel ID="UPListGroup" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxGridView ID="gvGroups" runat="server" OnDataBinding="gvGroups_DataBinding" />
+  <dx:ASPxButton ID="btnGrpNew" runat="server" AutoPostBack="false" Text="GrpNew" />
+  <dx:ASPxButton ID="btnGrpEdit" runat="server" AutoPostBack="false" Text="GrpEdit" />
+  <dx:ASPxButton ID="btnGrpDelete" runat="server" AutoPostBack="false" Text="GrpDelete" />
+  <asp:UpdatePanel ID="UPExtUsers" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxGridView ID="gvExtUser" runat="server" OnDataBinding="gvExtUser_DataBinding" />
+  <dx:ASPxLabel ID="lblExtUserCnt" runat="server" />
+  <dx:ASPxLabel ID="lblExtUserCntAns" runat="server" />
+  <dx:ASPxButton ID="btnExtNew" runat="server" AutoPostBack="false" Text="ExtNew" />
+  <dx:ASPxButton ID="btnExtEdit" runat="server" AutoPostBack="false" Text="ExtEdit" />
+  <dx:ASPxButton ID="btnExtDelete" runat="server" AutoPostBack="false" Text="ExtDelete" />
+  <asp:UpdatePanel ID="UPConUsers" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxPageControl ID="pageConUsers" runat="server" />
+  <dx:ASPxGridView ID="gvConUsers" runat="server" OnDataBinding="gvConUsers_DataBinding" />
+  <dx:ASPxLabel ID="lblConcUserCnt" runat="server" />
+  <dx:ASPxLabel ID="lblConcUserCntAns" runat="server" />
+  <dx:ASPxButton ID="btnConNew" runat="server" AutoPostBack="false" Text="ConNew" />
+  <dx:ASPxButton ID="btnConEdit" runat="server" AutoPostBack="false" Text="ConEdit" />
+  <dx:ASPxButton ID="btnConcDelete" runat="server" AutoPostBack="false" Text="ConcDelete" />
+  <dx:ASPxGridView ID="gvConADUsers" runat="server" OnDataBinding="gvConADUsers_DataBinding" />
+  <dx:ASPxLabel ID="lblConcADUserCnt" runat="server" />
+  <dx:ASPxLabel ID="lblConcADUserCntAns" runat="server" />
+  <dx:ASPxButton ID="btnConAdd" runat="server" AutoPostBack="false" Text="ConAdd" />
+  <asp:UpdatePanel ID="UPConnecteduser" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxGridView ID="gvConnectedUser" runat="server" OnDataBinding="gvConnectedUser_DataBinding" />
+  <dx:ASPxLabel ID="lblConnectedUserCnt" runat="server" />
+  <dx:ASPxLabel ID="lblConnectedUserCntAns" runat="server" />
+  <dx:ASPxButton ID="btnRefreshConuser" runat="server" AutoPostBack="false" Text="RefreshConuser" />
+  <dx:ASPxButton ID="btnDeleteConUser" runat="server" AutoPostBack="false" Text="DeleteConUser" />
+  <asp:UpdatePanel ID="UPConnectionLog" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxLabel ID="lbltitel" runat="server" />
+  <dx:ASPxDateEdit ID="dateeditlog" runat="server" />
+  <dx:ASPxButton ID="btnDeleteLog" runat="server" AutoPostBack="false" Text="DeleteLog" />
+  <dx:ASPxGridView ID="gvConnectionLog" runat="server" OnDataBinding="gvConnectionLog_DataBinding" OnHtmlRowPrepared="gvConnectionLog_HtmlRowPrepared" />
+  <asp:UpdatePanel ID="upPanelLoginAttempts" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxPanel ID="ASPxPanel1" runat="server" />
+  <dx:ASPxCheckBox ID="chkLoginAttempts" runat="server" />
+  <dx:ASPxLabel ID="lblNote" runat="server" />
+  <dx:ASPxSpinEdit ID="txtLoginAttempts" runat="server" />
+  <dx:ASPxButton ID="btnSaveLoginAttempts" runat="server" AutoPostBack="false" Text="SaveLoginAttempts" />
+  <dx:ASPxPanel ID="ASPxPanel2" runat="server" />
+  <dx:ASPxLabel ID="ASPxLabel1" runat="server" />
+  <dx:ASPxCheckBox ID="chkApp" runat="server" />
+  <dx:ASPxCheckBox ID="chkEmail" runat="server" />
+  <dx:ASPxCheckBox ID="chkRemem" runat="server" />
+  <dx:ASPxSpinEdit ID="spnRemem" runat="server" />
+  <dx:ASPxButton ID="btnSaveTWOFASettings" runat="server" AutoPostBack="false" Text="SaveTWOFASettings" />
+  <dx:ASPxLabel ID="ASPxLabel2" runat="server" />
+  <dx:ASPxComboBox ID="cmbUser" runat="server" />
+  <dx:ASPxButton ID="btnResetUserTwoFA" runat="server" AutoPostBack="false" Text="ResetUserTwoFA" />
+  <dx:ASPxPopupControl ID="GeneralWindow" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl4" runat="server" /></dx:ASPxPopupControl>
+  <dx:ASPxPopupControl ID="WinMessage" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl9" runat="server" /></dx:ASPxPopupControl>
+</form>
+</body>
+</html>
