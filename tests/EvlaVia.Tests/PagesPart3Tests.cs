@@ -83,5 +83,23 @@ namespace EvlaVia.Tests
             string saved = Post(page, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SAVE" }, { "cmbAuth", "0" }, { "txtUser", "CLERK2" }, { "txtPswd", "Secret#12345" }, { "txtConPswd", "Secret#12345" }, { "txtFullName", "Clerk Two" } });
             Assert.Contains("The licence allows no more users of this kind.", saved);
         }
+        [Fact]
+        public void ChangePasswordRefusesAMismatchAndAWeakPassword()
+        {
+            LoginAdmin();
+            string form = http.GetStringAsync(site.Url + "Change_Password.aspx").Result;
+            Assert.Contains("The new password and its confirmation do not match.", Post("Change_Password.aspx", form, new Dictionary<string, string> { { "txtNewPwd", "Secret#12345" }, { "txtConfirmPwd", "Other#12345" }, { "btnOk", "OK" } }));
+            Assert.Contains("The password is not strong enough.", Post("Change_Password.aspx", form, new Dictionary<string, string> { { "txtNewPwd", "abc" }, { "txtConfirmPwd", "abc" }, { "btnOk", "OK" } }));
+        }
+
+        [Fact]
+        public void LogoutEndsTheSession()
+        {
+            LoginAdmin();
+            Assert.DoesNotContain("window.top.location.href", http.GetStringAsync(site.Url + "NewGroup.aspx?ACTIONTYPE=1&GROUPID=0").Result);
+            Assert.Equal(HttpStatusCode.Found, http.GetAsync(site.Url + "logout.aspx").Result.StatusCode);
+            // the administration pages send the browser back to the login page
+            Assert.Contains("window.top.location.href=\"/Default.aspx\"", http.GetStringAsync(site.Url + "NewGroup.aspx?ACTIONTYPE=1&GROUPID=0").Result);
+        }
     }
 }

@@ -1,0 +1,32 @@
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="EvlaVia.AuditTrail" %>
+<%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
+<%-- The audit trail: events by date, user, event kind and location, listed in gvEvent (its callback) and exported through mnuExporter. --%>
+<!DOCTYPE html>
+<html xmlns="http://www.w3.org/1999/xhtml">
+<head runat="server"><title>Audit trail</title><link rel="stylesheet" href="css/site.css" /></head>
+<body>
+<form id="form1" runat="server">
+  <dx:ASPxRoundPanel ID="rpnlAuditTrail" runat="server" HeaderText="Audit trail">
+    <table id="tblCriteria" runat="server">
+      <tr><td><dx:ASPxCheckBox ID="chkDate" runat="server" Text="Date" AutoPostBack="true" OnCheckedChanged="chkDate_CheckedChanged" /></td>
+          <td><dx:ASPxLabel ID="lblfromdate" runat="server" Text="From" /> <dx:ASPxDateEdit ID="dtFromDate" runat="server" />
+              <dx:ASPxLabel ID="lbltodate" runat="server" Text="To" /> <dx:ASPxDateEdit ID="dtToDate" runat="server" /></td></tr>
+      <tr><td><dx:ASPxLabel ID="lblUserName" runat="server" Text="User" /></td><td><dx:ASPxDropDownEdit ID="chkUser" runat="server" /></td></tr>
+      <tr><td><dx:ASPxLabel ID="lblEvent" runat="server" Text="Event" /></td><td><dx:ASPxDropDownEdit ID="chklstEvent" runat="server" /></td></tr>
+      <tr><td><dx:ASPxLabel ID="lblLocation" runat="server" Text="Location" /></td><td><dx:ASPxButtonEdit ID="btnLocation" runat="server" /></td></tr>
+    </table>
+    <asp:HiddenField ID="HDNMODE" runat="server" /><asp:HiddenField ID="HDNFFID" runat="server" />
+    <dx:ASPxButton ID="btnShowAuditTrail" runat="server" Text="Show" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('gvEvent','');}" />
+  </dx:ASPxRoundPanel>
+  <dx:ASPxGridViewExporter ID="exporter" runat="server" />
+  <dx:ASPxRoundPanel ID="rpnlGrdEvent" runat="server" HeaderText="Events">
+    <dx:PanelContent ID="pnlGridContent" runat="server">
+      <dx:ASPxGridView ID="gvEvent" runat="server" OnCustomCallback="gvEvent_CustomCallback" OnHtmlRowPrepared="gvEvent_HtmlRowPrepared" OnHtmlDataCellPrepared="gvEvent_HtmlDataCellPrepared" OnDataBinding="gvEvent_DataBinding" />
+    </dx:PanelContent>
+  </dx:ASPxRoundPanel>
+  <dx:ASPxMenu ID="mnuExporter" runat="server" AutoPostBack="true" OnItemClick="mnuExporter_ItemClick"><Items><dx:MenuItem Name="PDF" Text="PDF" /><dx:MenuItem Name="XLS" Text="XLS" /><dx:MenuItem Name="XLSX" Text="XLSX" /><dx:MenuItem Name="RTF" Text="RTF" /><dx:MenuItem Name="CSV" Text="CSV" /></Items></dx:ASPxMenu>
+  <dx:ASPxButton ID="btnClose" runat="server" Text="Close" AutoPostBack="false" />
+  <dx:ASPxPopupControl ID="WinDocBrowser" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
+</form>
+</body>
+</html>
