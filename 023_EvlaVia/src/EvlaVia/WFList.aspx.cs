@@ -92,7 +92,7 @@ namespace EvlaVia
                 //create object of workflow class
                 Workflow workflow = new Workflow();
                 // Fetch all workflows with all fields
-                DataTable dtWF = workflow.GetWorkflowData(DataFillFormat.LongDescriptive);
+                DataTable dtWF = workflow.GetWorkflowData(DataFillFormat.GridFormat);
                 //  Bind along with data and save data in session
                 GrdMain.DataSource = dtWF;
                 // Save grid data in session

@@ -1,0 +1,31 @@
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="EvlaVia.WFList" %>
+<%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
+<%-- The workflows (WFList.FillGrid): new, edit, delete open the workflow designer's pages; "create copy" is a
+     callback of callbackMain (WF_CREATEWORKFLOWBYID); "REFRESHGRID" posts back after a change. --%>
+<!DOCTYPE html>
+<html xmlns="http://www.w3.org/1999/xhtml">
+<head runat="server"><title>Workflows</title><link rel="stylesheet" href="css/site.css" /></head>
+<body>
+<form id="form1" runat="server">
+  <asp:ScriptManager ID="ScriptManager1" runat="server" />
+  <dx:ASPxMenu ID="mnuNewWF" runat="server"><Items><dx:MenuItem Name="TINEWDESIGNER" Text="New (designer)" /><dx:MenuItem Name="TINEWMANUAL" Text="New" /></Items></dx:ASPxMenu>
+  <dx:ASPxMenu ID="mnuEditWF" runat="server"><Items><dx:MenuItem Name="EditWF" Text="Edit" /></Items></dx:ASPxMenu>
+  <dx:ASPxMenu ID="mnuDeleteWF" runat="server"><Items><dx:MenuItem Name="TIDelete" Text="Delete" /></Items></dx:ASPxMenu>
+  <dx:ASPxMenu ID="mnuCrCopy" runat="server"><Items><dx:MenuItem Name="TICrCopy" Text="Create copy" /></Items></dx:ASPxMenu>
+  <dx:ASPxMenu ID="mnuClose" runat="server"><Items><dx:MenuItem Name="Close" Text="Close" /></Items></dx:ASPxMenu>
+  <dx:ASPxCallbackPanel ID="callbackMain" runat="server" OnCallback="callbackMain_Callback">
+    <asp:UpdatePanel ID="upWorkflow" runat="server" UpdateMode="Conditional" OnUnload="upWorkflow_Unload"><ContentTemplate>
+      <dx:ASPxGridView ID="GrdMain" runat="server" KeyFieldName="WFID" OnDataBinding="GrdMain_DataBinding" OnHtmlDataCellPrepared="GrdMain_HtmlDataCellPrepared">
+        <Columns>
+          <dx:GridViewDataTextColumn FieldName="WFNAME" Caption="Workflow" />
+          <dx:GridViewDataTextColumn FieldName="WFDESC" Caption="Description" />
+          <dx:GridViewDataTextColumn FieldName="CREATEDBYNAME" Caption="Created by" />
+        </Columns>
+      </dx:ASPxGridView>
+    </ContentTemplate></asp:UpdatePanel>
+  </dx:ASPxCallbackPanel>
+  <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl3" runat="server" /></dx:ASPxPopupControl>
+  <dx:ASPxPopupControl ID="WinMessage" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl9" runat="server" /></dx:ASPxPopupControl>
+</form>
+</body>
+</html>
