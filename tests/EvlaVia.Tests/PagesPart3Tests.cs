@@ -19,6 +19,17 @@ namespace EvlaVia.Tests
             http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
         }
 
+        /// <summary>Runs SQL on the fixture's database (its SQL Server stand-in's port is the fixture's own).</summary>
+        void Sql(string sql)
+        {
+            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
+            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
+            {
+                c.Open();
+                new System.Data.SqlClient.SqlCommand(sql, c).ExecuteNonQuery();
+            }
+        }
+
         static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
 
         string Post(string page, string html, Dictionary<string, string> values)
@@ -100,6 +111,15 @@ namespace EvlaVia.Tests
             Assert.Equal(HttpStatusCode.Found, http.GetAsync(site.Url + "logout.aspx").Result.StatusCode);
             // the administration pages send the browser back to the login page
             Assert.Contains("window.top.location.href=\"/Default.aspx\"", http.GetStringAsync(site.Url + "NewGroup.aspx?ACTIONTYPE=1&GROUPID=0").Result);
+        }
+        [Fact]
+        public void TheWorkflowListShowsTheWorkflows()
+        {
+            Sql("INSERT INTO WFMASTER (WFID, WFNAME, WFDESC, CREATEDBY) VALUES ('WF00000901', 'Approval', 'Two-step approval', 'UR0001')");
+            LoginAdmin();
+            string list = http.GetStringAsync(site.Url + "WFList.aspx").Result;
+            Assert.Matches("<td[^>]*>Approval</td>", list);
+            Assert.Matches("<td[^>]*>ADMIN</td>", list);   // its creator's name
         }
     }
 }
