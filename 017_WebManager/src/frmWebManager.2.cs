@@ -18,11 +18,6 @@ namespace WebManager
     public partial class frmWebManager : XtraForm
     {
 
-        public DevExpress.XtraEditors.Repository.RepositoryItemPictureEdit btnStart;
-        public DevExpress.XtraEditors.Repository.RepositoryItemPictureEdit btnStop;
-        public DevExpress.XtraEditors.Repository.RepositoryItemPictureEdit btnRestart;
-        public DevExpress.XtraEditors.Repository.RepositoryItemImageComboBox cmbIcon;
-        private ServerManager mgr;
 
         /// <summary>
         /// Builds a fixed two-column table with COUNTRY as display text and CODE as the culture
@@ -661,13 +656,6 @@ namespace WebManager
             }
             return dt;
         }
-        private DevExpress.XtraEditors.SimpleButton btnCopy;
-        private DevExpress.XtraEditors.SimpleButton btnDelete;
-        private DevExpress.XtraEditors.SimpleButton btnEdit;
-        public DevExpress.XtraGrid.Views.Grid.GridView gvWeb;
-        internal DevExpress.Utils.ImageCollection imgIIService;
-        private DevExpress.XtraGrid.GridControl gdShare;
-        public DevExpress.XtraGrid.Views.Grid.GridView gvShare;
 
         #region Service Properties Event Handling
 

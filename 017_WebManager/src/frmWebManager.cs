@@ -14,6 +14,7 @@ using DevExpress.XtraEditors.Repository;
 using DevExpress.Utils;
 using DevExpress.Skins;
 using DevExpress.XtraBars;
+using brareRel;
 
 
 namespace WebManager

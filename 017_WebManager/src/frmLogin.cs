@@ -1,0 +1,68 @@
+using System;
+using System.Collections;
+using System.Data;
+using System.Windows.Forms;
+using Microsoft.Win32;
+
+namespace WebManager
+{
+    /// <summary>
+    /// The web manager's login (Program.login): a user of the administrators' group GR0001 with his USERMASTER
+    /// password; "remember me" keeps RemPass and UserID under HKLM Software\Melranex\DVWeb, which login() reads.
+    /// </summary>
+    public class frmLogin : DevExpress.XtraEditors.XtraForm
+    {
+        internal DevExpress.XtraEditors.TextEdit txtUserName = new DevExpress.XtraEditors.TextEdit();
+        internal DevExpress.XtraEditors.TextEdit txtPassword = new DevExpress.XtraEditors.TextEdit();
+        internal DevExpress.XtraEditors.CheckEdit chkRemember = new DevExpress.XtraEditors.CheckEdit();
+        internal DevExpress.XtraEditors.SimpleButton btnOK = new DevExpress.XtraEditors.SimpleButton();
+        internal DevExpress.XtraEditors.SimpleButton btnCancel = new DevExpress.XtraEditors.SimpleButton();
+
+        public frmLogin()
+        {
+            Text = GalbeRio.ModMain.strDVTitleWeb;
+            FormBorderStyle = FormBorderStyle.FixedDialog;
+            StartPosition = FormStartPosition.CenterScreen;
+            ClientSize = new System.Drawing.Size(300, 150);
+            var flow = new FlowLayoutPanel { Dock = DockStyle.Fill };
+            txtPassword.Properties.PasswordChar = '*';
+            chkRemember.Text = "Remember me";
+            btnOK.Text = "OK";
+            btnCancel.Text = "Cancel";
+            flow.Controls.AddRange(new Control[] { new Label { Text = "User name", AutoSize = true }, txtUserName,
+                new Label { Text = "Password", AutoSize = true }, txtPassword, chkRemember, btnOK, btnCancel });
+            Controls.Add(flow);
+            AcceptButton = btnOK;
+            CancelButton = btnCancel;
+            btnOK.Click += btnOK_Click;
+            btnCancel.Click += (s, e) => { DialogResult = DialogResult.Cancel; };
+        }
+
+        internal void btnOK_Click(object sender, EventArgs e)
+        {
+            try
+            {
+                DataTable dt = Program.objDB.cmdDataTable("SELECT USERID,USERNAME,USERPASSWORD FROM USERMASTER WHERE USERNAME='" + txtUserName.Text.Trim().Replace("'", "''") + "' AND DELFLAG='1'");
+                if (dt.Rows.Count == 0 || dt.Rows[0]["USERPASSWORD"].ToString() != GalbeRio.ModMain.EncryptString(txtPassword.Text))
+                {
+                    DevExpress.XtraEditors.XtraMessageBox.Show(this, Program.Message("UL1").ToString(), GalbeRio.ModMain.strDVTitleWeb, MessageBoxButtons.OK, MessageBoxIcon.Error);
+                    return;
+                }
+                string userId = dt.Rows[0]["USERID"].ToString();
+                // only administrators manage the site, as login() checks for a remembered user
+                if (Convert.ToString(Program.objDB.cmdExecuteScalar("SELECT USERID FROM USERGROUP WHERE USERID='" + userId + "' AND GROUPID='GR0001'", false)) == "-1")
+                {
+                    DevExpress.XtraEditors.XtraMessageBox.Show(this, Program.Message("UL2").ToString(), GalbeRio.ModMain.strDVTitleWeb, MessageBoxButtons.OK, MessageBoxIcon.Error);
+                    return;
+                }
+                Program.strUserId = userId;
+                Program.strUserName = dt.Rows[0]["USERNAME"].ToString();
+                RegistryKey key = Registry.LocalMachine.CreateSubKey(@"Software\Melranex\DVWeb");
+                key.SetValue("RemPass", chkRemember.Checked ? "True" : "False");
+                key.SetValue("UserID", chkRemember.Checked ? userId : "");
+                DialogResult = DialogResult.OK;
+            }
+            catch (Exception ex) { Program.WriteLog(ex.ToString()); }
+        }
+    }
+}
