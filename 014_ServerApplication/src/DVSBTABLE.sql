@@ -1634,3 +1634,14 @@ CREATE TABLE COLUMNWIDTH (
     LOGINFROM CHAR(1) NULL
 )
 GO
+-- 017 WebManager / 023 EvlaVia: a public share's link (TOKENID) to a file or folder (FFID) made by USERID, with its
+-- password (SETPWD, PWD) and expiry (EXPIREDT): the web manager's public shares, the web client's share page.
+CREATE TABLE SHARELINK (
+    TOKENID CHAR(25) NOT NULL,
+    FFID CHAR(10) NULL,
+    USERID CHAR(6) NULL,
+    SETPWD BIT NOT NULL DEFAULT 0,
+    PWD NVARCHAR(150) NULL,
+    EXPIREDT DATETIME NULL
+)
+GO
