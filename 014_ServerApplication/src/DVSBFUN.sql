@@ -520,6 +520,9 @@ RETURNS BIT
 AS
 BEGIN
     IF EXISTS (SELECT 1 FROM USERGROUP WHERE GROUPID = 'GR0001' AND USERID = @UID) RETURN 1
+    RETURN 0
+END
+GO
 
 -- ==== 023 EvlaVia (Main: the workflow report menus) ====
 

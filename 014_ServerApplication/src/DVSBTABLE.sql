@@ -1619,12 +1619,6 @@ CREATE TABLE EVENTNOTIFICATION (
     EVENTSTATUS CHAR(1) NOT NULL DEFAULT 'N'
 )
 GO
--- 023 EvlaVia: 'Y' on the item the user deleted itself (its contents carry only the delete flag): the recycle bin
--- lists these (RecycleBin, Main's recycle-bin count).
-ALTER TABLE FOLDERSTRUCTURE ADD SELFDELETEFLAG CHAR(1) NULL
-GO
-ALTER TABLE CONTAINER ADD SELFDELETEFLAG CHAR(1) NULL
-GO
 -- 023 EvlaVia: a user's width of a grid column (PROPERTYID: the column's property or standard column id), per client
 -- (LOGINFROM); USERID 'UR0000' holds the defaults (ClsGrid, procedure SETCOLUMNWIDTH).
 CREATE TABLE COLUMNWIDTH (

@@ -1,0 +1,138 @@
+using System;
+using System.IO;
+using System.Net.Sockets;
+using System.Windows.Forms;
+using Microsoft.Web.Administration;
+using Microsoft.Win32;
+using Xunit;
+
+namespace WebManager.Tests
+{
+    [Collection("web")]
+    public class WebManagerTests
+    {
+        readonly WebManagerFixture fx;
+        public WebManagerTests(WebManagerFixture fx) { this.fx = fx; }
+
+        static void Main() => R.Program.GetMethod("Main", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Static).Invoke(null, null);
+
+        static bool Listening(int port)
+        {
+            try { using (var c = new TcpClient()) { c.Connect("127.0.0.1", port); return true; } } catch (SocketException) { return false; }
+        }
+
+        /// <summary>The main window as Main opens it after the login, with the database and paths Main sets.</summary>
+        frmWebManager Open()
+        {
+            fx.WriteConfig(true);
+            R.Program.GetMethod("Applocation").Invoke(null, null);
+            R.Program.GetField("WebSiteName").SetValue(null, "EvlaVia");
+            R.Program.GetField("objDB").SetValue(null, new DBOperation.clsSQLDBOperation(fx.ConnectionString));
+            var f = new frmWebManager();
+            f.Show();
+            System.Windows.Forms.Application.DoEvents();
+            return f;
+        }
+
+        [Fact]
+        public void Start_without_the_file_server_setting_opens_the_installer()
+        {
+            fx.WriteConfig(false);
+            bool installer = false;
+            using (var b = new Boxes())
+            {
+                b.On("frmInstaller", f => installer = true);
+                Main();
+            }
+            Assert.True(installer);
+        }
+
+        [Fact]
+        public void Start_with_the_site_installed_logs_in_and_opens_the_main_window()
+        {
+            fx.WriteConfig(true);
+            Registry.LocalMachine.CreateSubKey(@"Software\Melranex\DVWeb").SetValue("RemPass", "False");
+            int tabs = -1;
+            using (var b = new Boxes())
+            {
+                b.On("frmLogin", f =>
+                {
+                    R.Get<DevExpress.XtraEditors.TextEdit>(f, "txtUserName").Text = "ADMIN";
+                    R.Get<DevExpress.XtraEditors.TextEdit>(f, "txtPassword").Text = "secret";
+                    R.Call(f, "btnOK_Click", f, EventArgs.Empty);
+                });
+                b.On("frmWebManager", f => tabs = R.Get<DevExpress.XtraTab.XtraTabControl>(f, "tcMain").TabPages.Count);
+                Main();
+            }
+            Assert.Equal("UR0001", R.Static("strUserId"));
+            Assert.Equal(7, tabs);
+        }
+
+        [Fact]
+        public void A_site_setting_is_saved_to_SERVERSETTINGS_and_the_session_timeout_to_web_config()
+        {
+            var f = Open();
+            using (new Boxes())
+            {
+                R.Get<DevExpress.XtraEditors.TextEdit>(f, "txtExNodeName").Text = "Outside";
+                R.Call(f, "btnExtNodeName_Click", f, EventArgs.Empty);
+                R.Get<DevExpress.XtraEditors.SpinEdit>(f, "spSession").Value = 45;
+            }
+            f.Close();
+            Assert.Equal("Outside", fx.Scalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='EXTNODENAME'"));
+            Assert.Contains("timeout=\"45\"", File.ReadAllText(Path.Combine(fx.AppDir, "Web.config")));
+        }
+
+        [Fact]
+        public void A_web_connection_is_cleared()
+        {
+            var f = Open();
+            using (new Boxes(DialogResult.Yes))
+            {
+                R.Call(f, "getConnectedUser");
+                Assert.Equal(1, R.Get<DevExpress.XtraGrid.Views.Grid.GridView>(f, "gvUser").RowCount);
+                R.Call(f, "btnClearConnection_Click", f, EventArgs.Empty);
+            }
+            f.Close();
+            Assert.False((bool)fx.Scalar("SELECT LOGIN FROM USERMASTER WHERE USERID='UR0002'"));
+        }
+
+        [Fact]
+        public void A_public_share_is_edited_then_deleted()
+        {
+            var f = Open();
+            using (var b = new Boxes(DialogResult.Yes))
+            {
+                b.On("frmShareConfig", d =>
+                {
+                    R.Get<DevExpress.XtraEditors.CheckEdit>(d, "chkPassword").Checked = true;
+                    R.Get<DevExpress.XtraEditors.TextEdit>(d, "txtPwd").Text = "pw";
+                    R.Call(d, "btnOK_Click", d, EventArgs.Empty);
+                });
+                R.Call(f, "getShares");
+                R.Call(f, "btnEdit_Click", f, EventArgs.Empty);
+                Assert.True((bool)fx.Scalar("SELECT SETPWD FROM SHARELINK WHERE TOKENID='TOKEN1'"));
+                R.Call(f, "btnDelete_Click", f, EventArgs.Empty);
+            }
+            f.Close();
+            Assert.Null(fx.Scalar("SELECT TOKENID FROM SHARELINK WHERE TOKENID='TOKEN1'"));
+        }
+
+        [Fact]
+        public void The_site_is_started_and_stopped_through_the_IIS_stand_in()
+        {
+            var mgr = new ServerManager();
+            if (mgr.Sites["EvlaVia"] == null) mgr.Sites.Add("EvlaVia", "http", "*:" + fx.SitePort + ":", fx.Site);
+            mgr.CommitChanges();
+            var site = new ServerManager().Sites["EvlaVia"];
+            Assert.Equal(ObjectState.Started, site.Start());
+            Assert.True(Listening(fx.SitePort));
+            var f = Open();
+            Assert.Equal("STARTED", ((string)R.Call(f, "getServiceStatus", "EvlaVia")).ToUpper());
+            site.Stop();
+            Assert.Equal("STOPPED", ((string)R.Call(f, "getServiceStatus", "EvlaVia")).ToUpper());
+            f.Close();
+            Assert.False(Listening(fx.SitePort));
+        }
+    }
+}
