@@ -562,6 +562,9 @@ BEGIN
         SET @N = @N + 1
     END
     RETURN @NAME
+END
+GO
+
 -- 1 when the user laid out the grid's columns for the folder (FOLDERSETTING rows other than the sort order
 -- 'SO0000'), else 0 (023 ClsGrid).
 CREATE FUNCTION DBO.ISCUSTOMISECOLUMN (@FOLDERID VARCHAR(10), @USERID CHAR(6))

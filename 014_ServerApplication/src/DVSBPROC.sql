@@ -2519,6 +2519,9 @@ BEGIN
         NOTES = ISNULL(@NOTES, NOTES), SECTIONID = ISNULL(@SECTIONID, SECTIONID), FLAGID = ISNULL(@FLAGID, FLAGID),
         CHECKOUTFLG = @CHECKOUTFLG, CHECKOUTBY = CASE WHEN @CHECKOUTFLG = 1 THEN @UID ELSE NULL END
     WHERE FILEID = @FFID
+END
+GO
+
 -- 023 EvlaVia's REST API (Melranex.svc.Folder.cs ExecuteStoreProcedureFolderDetail): folder lists with the columns
 -- fillListofFolderDetail reads. FLAG (RESTMelranex.Folder_getlistFlag): 0 the folder FOLDERID, 1 the cabinets,
 -- 2 folders checked out (by USERID when given), 3 folders with flag FOLDERFLAG (name), 4/5/6 folders created/modified/
