@@ -576,3 +576,12 @@ BEGIN
     RETURN 0
 END
 GO
+
+-- 017 WebManager: a user's name from his id (the public shares' grid: who shared the link).
+CREATE FUNCTION DBO.GETUSERNAME (@UID CHAR(6))
+RETURNS NVARCHAR(255)
+AS
+BEGIN
+    RETURN (SELECT USERNAME FROM USERMASTER WHERE USERID = @UID)
+END
+GO
