@@ -493,8 +493,6 @@ namespace WebManager
             {
                 //app path with dll
                 appPath = Assembly.GetExecutingAssembly().Location;
-                //To check where is the folder for the location of the dll and exe file
-                appPath = Microsoft.VisualBasic.Strings.StrConv(appPath, Microsoft.VisualBasic.VbStrConv.ProperCase, 0);
                 appPath = Path.GetDirectoryName(appPath);
             }
             catch (Exception Excep)

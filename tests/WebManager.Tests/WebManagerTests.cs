@@ -27,6 +27,7 @@ namespace WebManager.Tests
             fx.WriteConfig(true);
             R.Program.GetMethod("Applocation").Invoke(null, null);
             R.Program.GetField("WebSiteName").SetValue(null, "EvlaVia");
+            R.Program.GetField("LocRM").SetValue(null, new System.Resources.ResourceManager("WebManager.messages", R.Program.Assembly));
             R.Program.GetField("objDB").SetValue(null, new DBOperation.clsSQLDBOperation(fx.ConnectionString));
             var f = new frmWebManager();
             f.Show();
