@@ -43,7 +43,7 @@ namespace WebManager
             try
             {
                 DataTable dt = Program.objDB.cmdDataTable("SELECT USERID,USERNAME,PASSWARD FROM USERMASTER WHERE USERNAME='" + txtUserName.Text.Trim().Replace("'", "''") + "' AND DELFLAG='1'");
-                if (dt.Rows.Count == 0 || dt.Rows[0]["PASSWARD"].ToString() != GalbeRio.ModMain.EncryptString(txtPassword.Text))
+                if (dt.Rows.Count == 0 || dt.Rows[0]["PASSWARD"].ToString() != (GalbeRio.ModMain.EncryptString(txtPassword.Text) ?? ""))
                 {
                     DevExpress.XtraEditors.XtraMessageBox.Show(this, Program.Message("UL1").ToString(), GalbeRio.ModMain.strDVTitleWeb, MessageBoxButtons.OK, MessageBoxIcon.Error);
                     return;
