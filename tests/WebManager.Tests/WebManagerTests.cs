@@ -70,6 +70,36 @@ namespace WebManager.Tests
         }
 
         [Fact]
+        public void The_installer_stops_when_the_file_server_refuses_the_web_client()
+        {
+            // the file-server stand-in on the port the code names (another one already there answers alike)
+            System.Diagnostics.Process server = null;
+            if (!Listening(3831))
+            {
+                string exe = Path.Combine(fx.AppDir, "..", "..", "..", "..", "..", "stubs", "FileServer", "bin", "Debug", "net48", "FileServer.exe");
+                server = System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo("mono", "\"" + exe + "\"") { UseShellExecute = false });
+                for (int i = 0; i < 100 && !Listening(3831); i++) System.Threading.Thread.Sleep(100);
+            }
+            try
+            {
+                Open().Close();
+                int sites = new ServerManager().Sites.Count;
+                var f = new frmInstaller();
+                f.Show();
+                using (var b = new Boxes())
+                {
+                    R.Get<DevExpress.XtraEditors.TextEdit>(f, "txtServerName").Text = "127.0.0.1";
+                    R.Get<DevExpress.XtraEditors.TextEdit>(f, "txtPortNo").Text = WebManagerFixture.FreePort().ToString();
+                    f.btnNext_Click(f, EventArgs.Empty);
+                    Assert.Contains(new System.Resources.ResourceManager("WebManager.Properties.Resources", R.Program.Assembly).GetString("msg6"), b.Texts);
+                }
+                f.Close();
+                Assert.Equal(sites, new ServerManager().Sites.Count);
+            }
+            finally { if (server != null) { server.Kill(); server.WaitForExit(); } }
+        }
+
+        [Fact]
         public void A_site_setting_is_saved_to_SERVERSETTINGS_and_the_session_timeout_to_web_config()
         {
             var f = Open();
