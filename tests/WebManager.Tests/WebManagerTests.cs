@@ -52,8 +52,12 @@ namespace WebManager.Tests
         public void Start_with_the_site_installed_logs_in_and_opens_the_main_window()
         {
             fx.WriteConfig(true);
-            Registry.LocalMachine.CreateSubKey(@"Software\Melranex\DVWeb").SetValue("RemPass", "False");
+            var key = Registry.LocalMachine.CreateSubKey(@"Software\Melranex\DVWeb");
+            object remPass = key.GetValue("RemPass"), userId = key.GetValue("UserID");
+            key.SetValue("RemPass", "False");
             int tabs = -1;
+            try
+            {
             using (var b = new Boxes())
             {
                 b.On("frmLogin", f =>
@@ -64,6 +68,13 @@ namespace WebManager.Tests
                 });
                 b.On("frmWebManager", f => tabs = R.Get<DevExpress.XtraTab.XtraTabControl>(f, "tcMain").TabPages.Count);
                 Main();
+            }
+            }
+            finally
+            {
+                // the registry values come back as they were
+                foreach (var v in new[] { Tuple.Create("RemPass", remPass), Tuple.Create("UserID", userId) })
+                    if (v.Item2 == null) key.DeleteValue(v.Item1, false); else key.SetValue(v.Item1, v.Item2);
             }
             Assert.Equal("UR0001", R.Static("strUserId"));
             Assert.Equal(7, tabs);
