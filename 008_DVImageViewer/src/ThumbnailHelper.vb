@@ -21,6 +21,11 @@ Public Class ThumbnailHelper
 
     Private thumbnails_Renamed As Dictionary(Of String, Image)
 
+    ' The view a thumbnail is made for; it is part of the cache key.
+    Public Enum mode As Integer
+        DocumentView = 0
+    End Enum
+
     Public Sub New()
     End Sub
 

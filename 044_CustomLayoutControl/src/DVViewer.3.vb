@@ -21,21 +21,6 @@ Partial Public Class DVViewer
 #End Region
 
 #Region "Properties"
-    Public Property DocFieldName As String
-    ''' <summary>
-    ''' Document selection captured at a Ctrl/Shift press on the document grid, restored at MouseUp.
-    ''' </summary>
-    Private Property SelectedMasterRows() As Integer()
-    Private Property NoActionPage As Boolean
-    Private Property NoActionDocument As Boolean
-    ''' <summary>
-    ''' 1-based position of the focused page, or -1 when no page is focused.
-    ''' </summary>
-    Public Property CurrentPagePosition As Short
-
-    Public Property GetFocusedPageInfo As System.Data.DataRow
-    Public Property GetFocusedDocInfo As System.Data.DataRow
-
 #End Region
 
 #Region "Methods"
@@ -436,13 +421,13 @@ Partial Public Class DVViewer
 
             If e.Button = MouseButtons.Left And (Not Me.downhitInfo Is Nothing) Then
 
-                Dim dragSize As Drawing.Size = SystemInformation.DragSize
+                Dim dragSize As System.Drawing.Size = SystemInformation.DragSize
 
 
                 ' A drag starts only once the pointer leaves a SystemInformation.DragSize box
                 ' centred on the press point. With a 4x4 size and a press at (100,50), the box
                 ' spans x 98-101 and y 48-51, so moving to x=102 starts the drag.
-                If Not New Drawing.Rectangle(New Point(CType(Me.downhitInfo.HitPoint.X - dragSize.Width / 2, Integer), CType(Me.downhitInfo.HitPoint.Y - dragSize.Height / 2, Integer)), dragSize).Contains(New Point(e.X, e.Y)) Then
+                If Not New System.Drawing.Rectangle(New Point(CType(Me.downhitInfo.HitPoint.X - dragSize.Width / 2, Integer), CType(Me.downhitInfo.HitPoint.Y - dragSize.Height / 2, Integer)), dragSize).Contains(New Point(e.X, e.Y)) Then
 
                     ' Verify if the row to drag is not the last one.
                     If Me.downhitInfo.RowHandle < pView1.RowCount Then

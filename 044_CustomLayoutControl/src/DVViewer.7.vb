@@ -190,7 +190,7 @@ Partial Public Class DVViewer
         Dim j As Short
         Dim mergingDocPagerowIndex As Short
         Try
-            If PrevNext = MergeTo.mergePrevious Then
+            If PrevNext = MergeTo.MovePrevious Then
                 If GridView1.FocusedRowHandle <= 0 Then Return
                 mergingmasterpk = Convert.ToInt32(GridView1.GetRowCellValue(GridView1.FocusedRowHandle - 1, MasterTablePKName))
                 mergingDocPagerowIndex = GridView1.FocusedRowHandle - 1

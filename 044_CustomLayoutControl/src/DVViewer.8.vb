@@ -15,7 +15,6 @@ Partial Public Class DVViewer
 
 #Region "Memeber and Properties"
 
-    Public Property UserControlMode As ControlMode
 
     Public Class FocusArg
         Public FocusOn As SelectionOn
