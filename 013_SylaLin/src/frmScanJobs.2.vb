@@ -11,10 +11,6 @@ Partial Public Class frmScanJobs
 
 #Region "Global Variables"
 
-    ''' <summary>
-    ''' The replkpbarval.
-    ''' </summary>
-    Private WithEvents replkpbarval As RepositoryItemLookUpEdit
     Private WithEvents chkPassOnVal As RepositoryItemCheckEdit
 
 #End Region

@@ -31,22 +31,6 @@ Partial Public Class frmScanJobs
     End Sub
 #Region "Global Variables"
 
-    Dim dtscanSetting As DataTable = New DataTable
-    Dim dtscan_barcode As DataTable = New DataTable
-    Dim dtscan_barcodemap As DataTable = New DataTable
-    Dim arrbrcd As ArrayList = New ArrayList
-    Dim dtBarcode As DataTable = New DataTable
-    Dim dtADR As DataTable = New DataTable
-    Dim repPicImg As RepositoryItemPictureEdit = New RepositoryItemPictureEdit()
-    Dim repPicEdit As RepositoryItemPictureEdit = New RepositoryItemPictureEdit()
-    Dim repPicDel As RepositoryItemPictureEdit = New RepositoryItemPictureEdit()
-    Dim chk As RepositoryItemCheckEdit = New RepositoryItemCheckEdit()
-    Dim txtName As RepositoryItemTextEdit = New RepositoryItemTextEdit()
-    Dim chkBrcd As RepositoryItemCheckEdit = New RepositoryItemCheckEdit()
-    Dim oGdPictureImaging As GdPicture10.GdPictureImaging = New GdPicture10.GdPictureImaging
-    Dim replkpbarval As RepositoryItemLookUpEdit = New RepositoryItemLookUpEdit()
-    Dim dtprofbarcd As DataTable = New DataTable
-    Dim dtScanBarcode_repository As DataTable = New DataTable
 #End Region
 #Region "Barcode Settings"
 

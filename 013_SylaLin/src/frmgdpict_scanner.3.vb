@@ -11,57 +11,17 @@ Partial Public Class frmgdpict_scanner
     Inherits DevExpress.XtraEditors.XtraForm
 
 
-    ''' <summary>
-    ''' Field initializers run before the constructor body, so MainModule.objUserDefaults must be
-    ''' ready before this form is created. The cache location is joined without adding a separator,
-    ''' so it has to end with one.
-    ''' </summary>
-    Dim strScanFolderName As String = MainModule.objUserDefaults.GetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.LocalCacheLocation, Nothing) & "Melranex\Scanner\"
-    ''' <summary>
-    ''' Unlike the scanner folder, this path has no trailing backslash, so anything joined to it
-    ''' must add its own.
-    ''' </summary>
-    Dim strAdrFoldername As String = MainModule.objUserDefaults.GetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.LocalCacheLocation, Nothing) & "Melranex\ADR"
-    Dim dtADR As New Data.DataTable
-    Dim pkChangeid As Integer = 0
-    Dim dsScan_Setting As New DataSet
-    Dim blndonescanning As Boolean = False
     Dim scanfile As String
     Dim strFormid As String
-    Dim dsscan As New DataSet
-    Dim dtMaster As New Data.DataTable
-    Dim dtChild As New Data.DataTable
-    Dim dtChanges As New Data.DataTable
-    Dim GridLevelNode1 As New GridLevelNode
 
 
-    Dim pic As New RepositoryItemPictureEdit
 
-    Dim blnresponse As Boolean = False
-    Dim arr As New ArrayList
-    Dim blnmousedown As Boolean = False
-    Dim repspnedit As New RepositoryItemSpinEdit
-    Dim repDateedit As New DevExpress.XtraEditors.Repository.RepositoryItemDateEdit
-    Dim repcmbedit As New RepositoryItemComboBox
-    Dim repchkedit As New DevExpress.XtraEditors.Repository.RepositoryItemCheckEdit
-    Friend repbtn_Add_Sim As New RepositoryItemPictureEdit
-    Friend repbtn_Add_bat As New RepositoryItemPictureEdit
-    Dim pg_sep As Separator = Separator.NONE
-    Dim strfilling_manual As String = "True"
-    Dim gdPicPdf As GdPicturePDF = New GdPicturePDF
-    Dim m_aFiles As System.Collections.Generic.List(Of String) = New System.Collections.Generic.List(Of String)
-    Dim m_nID As Integer = 0
-    Dim m_nID1 As Integer = 0
-    Dim strfilter As New ArrayList
     Dim blntabview3 As Boolean
     Dim blntab2btn As Boolean
     Dim retry As Integer
     Dim strfldpath As String
 
-    Dim STRIMAGELIST() As String = {".WMF", ".TIF", ".TIFF", ".JPEG", ".JPG", ".BMP", ".GIF", ".PNG", ".JBIG2", ".EXR", ".J2K", ".JP2", ".PBM", ".TGA", ".WBMP", ".WMF", ".XMP", ".ICO", ".JPE", ".JFIF", ".JB2", ".DCM"}
-    Dim blngridisediting As Boolean = False
 
-    Dim blntrvfilling As Boolean = False
 
 
     ''' <summary>

@@ -14,69 +14,22 @@ Partial Public Class frmgdpict_scanner
 #Region "File level variables"
 
     'to avoid condition checking after particular image
-    Private blnredact As Boolean = False
-    Private blnuseraddedname As Boolean = False
-
-    Public blndonotpromptclosingmsg As Boolean = False
-    Public DefaultIconCount As Integer = 0
 
 
-    Dim blnisminimisedbyme As Boolean = False
-    Dim blnupdatingTracker As Boolean = False
-    Dim blnSkipBarcodeSeparator As Boolean = False
-    Dim blnSepOnBrcdValChange As Boolean = False
-    Dim blnPasteEnable As Boolean = False
-    Dim blnscanstart As Boolean = False
-    Dim ADRPercent As Double = 80
-    Dim erasersize As Single = 25
-    Dim blnfillPage As Boolean = False
-    Dim blnerase As Boolean = False
-    Dim blnselectionerase As Boolean = False
-    Dim blnZoneOCR As Boolean = False
-    Dim blnsetdvscan As Boolean = False
-    Dim blncustomname As Boolean = False
-    Dim blnmrufilename As Boolean = False
-    Dim blnIntializeDone As Boolean = False
+
     Private WithEvents frmOpVault As New OpenVault.frmOpenvault
-    Dim blnupdating As Boolean = False
-    Dim arrDest As New ArrayList
-    Dim blnscanProf As Boolean = False
-    Friend WithEvents Folder As New DevExpress.XtraTreeList.Columns.TreeListColumn
-    Friend WithEvents Path As New DevExpress.XtraTreeList.Columns.TreeListColumn
-    Friend WithEvents Notes As New DevExpress.XtraTreeList.Columns.TreeListColumn
-    Friend WithEvents SEID As New DevExpress.XtraTreeList.Columns.TreeListColumn
-    Friend WithEvents OWNERID As New DevExpress.XtraTreeList.Columns.TreeListColumn
-    Friend WithEvents ICONID As New DevExpress.XtraTreeList.Columns.TreeListColumn
-    ''' <summary>
-    ''' Both paths are built once from the TEMPFOLDER setting when the form is constructed. A later
-    ''' change to that setting does not affect them.
-    ''' </summary>
-    Dim strScanFolderName As String = objUserDefaults.GetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.TEMPFOLDER) & "Melranex\Scanner\"
-    Dim strAdrFoldername As String = objUserDefaults.GetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.TEMPFOLDER) & "Melranex\ADR"
 
 #End Region
 
-    Dim dtMaster, dtChild, dtChanges As New DataTable 'property profile data table
-    Private GridLevelNode1 As New DevExpress.XtraGrid.GridLevelNode
 
-    Private pic As New DevExpress.XtraEditors.Repository.RepositoryItemPictureEdit
 
-    Private oGdPictureImaging As GdPictureImaging = New GdPictureImaging
 
 #Region "MULTISINGLEDOC"
 
-    Dim repspnedit As New DevExpress.XtraEditors.Repository.RepositoryItemSpinEdit
-    Dim repcmbedit As New DevExpress.XtraEditors.Repository.RepositoryItemComboBox
-    Private WithEvents repbtn_Add_Sim As New DevExpress.XtraEditors.Repository.RepositoryItemPictureEdit
-    Private WithEvents repbtn_Add_bat As New DevExpress.XtraEditors.Repository.RepositoryItemPictureEdit
-    Friend WithEvents repLkpupEdit As New DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit
 
 #End Region
 
-    Dim gdPicPdf As New GdPicturePDF
 
-    Dim m_nID As Integer = 0
-    Dim m_nID1 As Integer = 0
 
     Public Sub New(ByRef objdb As DBOperation.clsSQLDBOperation)
 

@@ -218,8 +218,6 @@ Partial Public Class frmgdpict_scanner
     Private strtesslib As String
     Private blnnew As Boolean
     Private strScanSettings As String
-    Private downhitInfo As DevExpress.XtraGrid.Views.Layout.ViewInfo.LayoutViewHitInfo
-    Private downHitView As DevExpress.XtraGrid.Views.Layout.LayoutView
     Private m_imageid As Integer
     Private strfilename As String
     Private strDocName As String
