@@ -1391,7 +1391,7 @@ Protected Overrides Sub OnStart(ByVal args() As String)
 
             Dim bsLicense As String = "YOUR_PDFXCHANGE_LICENSE_KEY"
             Dim IniPath As String = Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData) + "\Melranex\settings.dat"
-            m_Inst = DirectCast(Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(New Guid("973BF60B-4CC6-4BE0-B408-3D80E07FC2E6"))), PDFXEdit.PXV_Inst)
+            m_Inst = New PDFXEdit.PXV_Inst
             If IniPath.Length <> 0 Then
                 pIni = m_Inst.CreateString(IniPath)
             End If
