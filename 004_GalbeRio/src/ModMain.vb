@@ -172,6 +172,21 @@ Public Module ModMain
         All = Client
         DV = Client
         File = Client
+        ' names the scanning station (013) uses for the client's log
+        Log = Client
+        ScanLog = Client
+        DBLog = Client
+        DB = Client
+        FileEvent = Client
+        UserActivities = Client
+        ErrorLog = Client
+        Any = Client
+        [System] = Client
+        clsArchiving = Client
+        dvClient = Client
+        Both = Client
+        [Event] = Client
+        Application = Client
     End Enum
     Public Enum DocLoadType
         PhysicalPath

@@ -777,12 +777,21 @@ Public Class DVViewer
         Document = 0
         Page = 1
         NoSelection = 2
+        ' names the scanning station (013) uses: the document, and the gallery with nothing under the pointer
+        Doc = Document
+        Gallery = NoSelection
     End Enum
 
     Public Enum SelectDocPosition As Integer
         MoveFirst = 0
         MoveLast = 1
         Custom = 2
+        ' names the scanning station (013) uses: the document it names (or, with -1, the last one)
+        Focused = Custom
+        Current_position = Custom
+        CurrentPos = Custom
+        Same = Custom
+        NONE = Custom
     End Enum
 
     Public Sub FillGallery(ByVal DocPos As SelectDocPosition, Optional ByVal DocId As Integer = -1, Optional ByVal PageID As Integer = -1)
@@ -929,6 +938,12 @@ Public Class DVViewer
         MoveLast = 1
         MovePrevious = 2
         MoveNext = 3
+        ' names the scanning station (013) uses; Current stays where the focus is
+        DocumentFirst = MoveFirst
+        FirstPage = MoveFirst
+        DocumentLast = MoveLast
+        DocumentNext = MoveNext
+        Current = 4
     End Enum
 
     Public Sub MovePosition(ByVal mv As MoveTo)

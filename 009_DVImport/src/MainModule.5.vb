@@ -35,6 +35,11 @@ Partial Public Module MainModule
         NEWFOLDER = 10
         EXPORT = 11
         SETAVAILABLEPROFILE = 12
+        ' names the scanning station (013) uses
+        VIEW_RIGHT = READ
+        WRITE1 = NEWFILE
+        DELETE = OVERWRITEANDDELETE
+        ADDFOLDER = NEWFOLDER
     End Enum
     Public Enum RTNRIGHT
         CREATERECORDS = 1

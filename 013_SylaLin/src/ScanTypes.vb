@@ -12,3 +12,36 @@ Public Delegate Sub DisplayThumb(ByVal psd As frmgdpict_scanner.PostScanData)
 Public Class frmNewADR
     Inherits DevExpress.XtraEditors.XtraForm
 End Class
+
+Partial Public Class frmgdpict_scanner
+    ''' <summary>The Tesseract language code of the OCR language picked in the OCR menu.</summary>
+    Private ocrLang As String
+
+    ''' <summary>Releases every OCR language button of the OCR menu but the one of this language.</summary>
+    Private Sub removeChk_otherbtns_ocr(ByVal Language As Object)
+        For Each lnk As DevExpress.XtraBars.BarItemLink In popmnuOCRLang.ItemLinks
+            Dim btn = TryCast(lnk.Item, DevExpress.XtraBars.BarButtonItem)
+            If btn IsNot Nothing AndAlso btn.Caption.ToUpper(Cl_En) <> Language.ToString.ToUpper(Cl_En) Then btn.Down = False
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Rights on a drawer, folder or file by its security id and owner: the administrator and the owner have all;
+    ''' others have what the security rows give their user or group (URIGHTS, one Y/N per right); with no security
+    ''' id, the file's own rights.
+    ''' </summary>
+    Private Function FileFolderRight(ByVal Secuid As String, ByVal OwnId As String, ByVal FR As DVImport.MainModule.RIGHT, Optional ByVal strFileiD As String = Nothing, Optional ByVal drsecTable() As DataRow = Nothing) As Boolean
+        If DVImport.MainModule.blnIsAdmin Then Return True
+        If Secuid Is Nothing OrElse Secuid = "" Then Return DVImport.MainModule.FileFolderRight(strFileiD, FR)
+        If DVImport.MainModule.strUserId = OwnId Then Return True
+        If drsecTable Is Nothing AndAlso dsSecurityRight IsNot Nothing Then drsecTable = dsSecurityRight.Tables(0).Select("SECURITYID='" & Secuid & "'")
+        If drsecTable Is Nothing OrElse drsecTable.Length = 0 Then Return strFileiD <> "" AndAlso DVImport.MainModule.FileFolderRight(strFileiD, FR)
+        Dim group As Boolean = False
+        For Each dr As DataRow In drsecTable
+            Dim yes As Boolean = dr("URIGHTS").ToString.Substring(CInt(FR) - 1, 1) = "Y"
+            If dr("USERID").ToString.StartsWith("UR") Then Return yes
+            group = group Or yes
+        Next
+        Return group
+    End Function
+End Class

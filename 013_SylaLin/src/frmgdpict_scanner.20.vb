@@ -379,7 +379,7 @@ Partial Public Class frmgdpict_scanner
             ' profile lookup.
             If Me.blntrvfilling = True Then Exit Sub
             ' The node must grant write rights before it can be used as the filing folder.
-            If Me.FileFolderRight(e.Node("SEID"), e.Node("OWNERID"), MainModule.RIGHT.WRITE1, Nothing, Nothing) = True Then
+            If Me.FileFolderRight(e.Node("SEID"), e.Node("OWNERID"), DVImport.MainModule.RIGHT.WRITE1, Nothing, Nothing) = True Then
                 If e.Node("PATH").ToString <> "" Then
                     Me.GetSection_Batch(e.Node("PATH"))
                     Me.strfolderid = strfolder

@@ -67,6 +67,13 @@ Partial Public Class ProfileProperty
         none = OtherThanPDF
         NoOCRNoDirectText = OtherThanPDF
         EditProfile = OtherThanPDF
+        ' names the scanning station (013) gives these states: a scan left without OCR, a scan to be OCRed, an import
+        OFF = NotdoOCRScan
+        NO = NotdoOCRScan
+        No_OCR = NotdoOCRScan
+        EnableOCR = Scan
+        Manual = Scan
+        FromImport = Import
     End Enum
 
     Public Enum AuditEvent

@@ -1,0 +1,93 @@
+Imports DBOperation
+Imports JalraVex
+
+''' <summary>
+''' The scanning station's session module. The session itself (database, user, rights, settings, messages) is the
+''' client's, set up by DVImport.MainModule.Main: the members here are that session under the names this program
+''' reads, and the few values that are the station's own.
+''' </summary>
+Public Module MainModule
+    ''' <summary>Separator of the fields of a barcode rule (SCAN_BARCODE.RULE).</summary>
+    Public strseparator_2 As String = GalbeRio.ModMain.strProfile_Sep
+    Public dsSecurityRight As DataSet
+
+    Public Property objdb As clsSQLDBOperation
+        Get
+            Return DVImport.MainModule.objDB
+        End Get
+        Set(value As clsSQLDBOperation)
+            DVImport.MainModule.objDB = value
+        End Set
+    End Property
+
+    Public Property objUserDefaults As MelranexUserSettings.UserSettings
+        Get
+            Return DVImport.MainModule.objUserDefaults
+        End Get
+        Set(value As MelranexUserSettings.UserSettings)
+            DVImport.MainModule.objUserDefaults = value
+        End Set
+    End Property
+
+    Public ReadOnly Property Cl_En As Globalization.CultureInfo
+        Get
+            Return DVImport.MainModule.Cl_En
+        End Get
+    End Property
+
+    Public Property dsFile As DataSet
+        Get
+            Return DVImport.MainModule.dsFile
+        End Get
+        Set(value As DataSet)
+            DVImport.MainModule.dsFile = value
+        End Set
+    End Property
+
+    Public ReadOnly Property blnshowbarcode As Boolean
+        Get
+            Return GalbeRio.ModMain.blnshowbarcode
+        End Get
+    End Property
+
+    ''' <summary>The scanner window's size and place ("width,height,left,top,state"), kept in the user's settings.</summary>
+    Public Property ScannerSize As String
+        Get
+            Return GalbeRio.XMLFlags.getXml("ScannerSize")
+        End Get
+        Set(value As String)
+            GalbeRio.XMLFlags.editXml("ScannerSize", value)
+        End Set
+    End Property
+
+    Public ReadOnly Property strSkinName As String
+        Get
+            Return DevExpress.LookAndFeel.UserLookAndFeel.Default.SkinName
+        End Get
+    End Property
+
+    Public Function Message(ByVal Tag As String) As String
+        Return DVImport.MainModule.Message(Tag)
+    End Function
+
+    Public Sub WaitCursor()
+        DVImport.MainModule.WaitCursor()
+    End Sub
+
+    Public Sub DefaultCursorSB()
+        DVImport.MainModule.DefaultCursorSB()
+    End Sub
+
+    Public Function IsCabinetRestricted(ByVal CabinetID As String) As Boolean
+        Return DVImport.MainModule.IsCabinetRestricted(CabinetID)
+    End Function
+
+    Public Sub setSpellCheckProperties(ByRef spellcheckerDV As DevExpress.XtraSpellChecker.SpellChecker)
+        DVImport.MainModule.setSpellCheckProperties(spellcheckerDV)
+    End Sub
+
+    Public Function IsFileFolderExistByPath(ByVal strPath As String) As Boolean
+        Dim id As Object = objdb.cmdExecuteScalar("SELECT DBO.IDFROMPATH('" & strPath.Replace("'", "''") & "')", False)
+        Return id IsNot Nothing AndAlso Not IsDBNull(id) AndAlso id.ToString <> ""
+    End Function
+End Module
