@@ -10,6 +10,14 @@ Public Module MainModule
     ''' <summary>Separator of the fields of a barcode rule (SCAN_BARCODE.RULE).</summary>
     Public strseparator_2 As String = GalbeRio.ModMain.strProfile_Sep
     Public dsSecurityRight As DataSet
+    ''' <summary>The client's name for the scanning station's messages.</summary>
+    Public Const MELRANEX_IDENTITY_SB As String = "MELRANEX_IDENTITY_SMB_V5.7"
+    ' State of a delete through clsDeleteFileFolders, read by the scanner window afterwards.
+    Public blnDeleteFailed As Boolean
+    Public blnGlbCheckRights As Boolean
+    Public ExistMessage As Boolean
+    Public objProg As Object
+    Public blnIsSpellCheckEnabled As Boolean
 
     Public Property objdb As clsSQLDBOperation
         Get
@@ -65,6 +73,29 @@ Public Module MainModule
             Return DevExpress.LookAndFeel.UserLookAndFeel.Default.SkinName
         End Get
     End Property
+
+    Public Sub LoadApplicationIcon(ByVal frm As Form)
+        DVImport.MainModule.LoadApplicationIcon(frm)
+    End Sub
+
+    ''' <summary>The next id of a table's key: prefix and a number of digits (SC000001 ...), from the highest one in use.</summary>
+    Public Function GETMAXNO(ByVal strTable As String, ByVal strPrefix As String, ByVal intDigits As Integer) As String
+        Dim col As String = If(strTable.ToUpper(Cl_En) = "SCANSETTING", "SCAN_SETTING_ID", strTable & "ID")
+        Dim tbl As String = If(strTable.ToUpper(Cl_En) = "SCANSETTING", "SCAN_SETTING", strTable)
+        Dim max As Object = objdb.cmdExecuteScalar("SELECT MAX(" & col & ") FROM " & tbl)
+        Dim n As Integer = 0
+        If max IsNot Nothing AndAlso Not IsDBNull(max) AndAlso max.ToString.Length > strPrefix.Length Then n = CInt(max.ToString.Substring(strPrefix.Length))
+        Return strPrefix & (n + 1).ToString.PadLeft(intDigits, "0"c)
+    End Function
+
+    Public Function SecurityTableSchema() As DataTable
+        Dim dtSecurity As New DataTable("SECURITY")
+        dtSecurity.Columns.Add("SECURITYID")
+        dtSecurity.Columns.Add("USERID")
+        dtSecurity.Columns.Add("URIGHTS")
+        dtSecurity.PrimaryKey = New DataColumn() {dtSecurity.Columns("SECURITYID"), dtSecurity.Columns("USERID")}
+        Return dtSecurity
+    End Function
 
     Public Function Message(ByVal Tag As String) As String
         Return DVImport.MainModule.Message(Tag)

@@ -45,3 +45,62 @@ Partial Public Class frmgdpict_scanner
         Return group
     End Function
 End Class
+
+''' <summary>The icon description CreateIconIndirect takes (user32 ICONINFO), for the drag cursors.</summary>
+Friend Structure IconInfo
+    Dim fIcon As Boolean
+    Dim xHotspot As Int32
+    Dim yHotspot As Int32
+    Dim hbmMask As IntPtr
+    Dim hbmColor As IntPtr
+End Structure
+
+''' <summary>What an undo snapshot (the ACTIONID of the undo table) records was done to the pages.</summary>
+Public Enum ActionId As Integer
+    RotateLeft = 1
+    RotateRight = 2
+    Crop = 3
+    CleanUP = 4
+    RemoveHolePunch = 5
+    DeleteBlankPage = 6
+    RescanInsertPages = 7
+    RescanReplaceFirstPage = 8
+    RescanReplaceSelectedPages = 9
+End Enum
+
+Partial Public Class frmgdpict_scanner
+    Private iScan_OCR_apnd As Integer = -1
+    Private blnStatusScan As Boolean
+    Private blnScan As Boolean
+    Private blnDelete As Boolean
+    Private strscan_filename As String
+    Private iScanner_LeftPanel_WD As Integer
+    ''' <summary>The names of the documents that the last import filed.</summary>
+    Private arrScanFilesImported As New ArrayList
+    Private frmDelYesNo As frmYesNo
+    ''' <summary>The last ten folder searches and file names typed (column DOCNAME), for the drop-downs.</summary>
+    Private dtfoldersrch As DataTable = NameList("FOLDERSEARCH")
+    Private dtFileName As DataTable = NameList("FILENAME")
+
+    Private Shared Function NameList(ByVal name As String) As DataTable
+        Dim dt As New DataTable(name)
+        dt.Columns.Add("DOCNAME")
+        Return dt
+    End Function
+
+    ''' <summary>The 1-based place of a document among the scanned documents (MASTER, by ORDERID).</summary>
+    Private Function CurrentDocIndx(ByVal DocId As Integer) As Integer
+        Dim rows() As DataRow = dsscan.Tables("MASTER").Select("", "ORDERID")
+        For i As Integer = 0 To rows.Length - 1
+            If CInt(rows(i)("DOCID")) = DocId Then Return i + 1
+        Next
+        Return 0
+    End Function
+
+    ''' <summary>To the previous document, as FirstDoc, NextDoc and LastDoc go to theirs.</summary>
+    Private Sub PrevDoc(ByVal blnmovedocposition As Boolean)
+        If dsscan.Tables("MASTER").Rows.Count = 0 Then Exit Sub
+        If blnmovedocposition Then sylaLin.MoveDocumentPosition(DVImageViewer.DVViewer.MoveTo.MovePrevious)
+        NextDoc(False)
+    End Sub
+End Class

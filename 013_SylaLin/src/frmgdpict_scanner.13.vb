@@ -524,7 +524,7 @@ Partial Public Class frmgdpict_scanner
                             ' If the desktop already has this name, a counter is added before the
                             ' extension until a free name is found. For example, with Invoice.pdf
                             ' and Invoice_0.pdf present, the copy becomes Invoice_1.pdf.
-                            Dim strscanmstr As String = System.Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\" & Path.GetFileName(strScanFolderName & dv("FILENAMEPATH").ToString())
+                            Dim strscanmstr As String = System.Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\" & System.IO.Path.GetFileName(strScanFolderName & dv("FILENAMEPATH").ToString())
                             Dim strexistext As String = strscanmstr
                             If System.IO.File.Exists(strscanmstr) = True Then
                                 blnExtwindexist = True
@@ -533,7 +533,7 @@ Partial Public Class frmgdpict_scanner
                                     strexistext = strScanFolderName & dv("FILENAMEPATH").ToString()
                                     ' The extension is stripped twice, so a name such as
                                     ' Scan.tif.pdf yields Scan_0.pdf.
-                                    strextfilename = System.Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\" & Path.GetFileNameWithoutExtension(Path.GetFileNameWithoutExtension(strexistext)) & "_" & intfcount & Path.GetExtension(strexistext)
+                                    strextfilename = System.Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\" & System.IO.Path.GetFileNameWithoutExtension(System.IO.Path.GetFileNameWithoutExtension(strexistext)) & "_" & intfcount & System.IO.Path.GetExtension(strexistext)
                                     If System.IO.File.Exists(strextfilename) = True Then
                                         blnExtwindexist = True
                                     Else
@@ -628,7 +628,7 @@ Partial Public Class frmgdpict_scanner
                     Dim objipc As New clsIPC
                     ' One IMPORT message is sent for each distinct destination.
                     For Each str As String In dslist
-                        objipc.clsSendAddinsIPC.setAndSendMessage("IMPORT?" & Path.GetFileName(str), MELRANEX_IDENTITY_SB)
+                        objipc.clsSendAddinsIPC.setAndSendMessage("IMPORT?" & System.IO.Path.GetFileName(str), MELRANEX_IDENTITY_SB)
                     Next str
                     ' The import counts as complete only when arrScanFilesImported has as many
                     ' entries as the first dsFile table has rows. A partial import leaves the
@@ -686,7 +686,7 @@ Partial Public Class frmgdpict_scanner
                     clsFile.Import()
                     Dim objipc As New clsIPC
                     For Each str As String In dslist
-                        objipc.clsSendAddinsIPC.setAndSendMessage("IMPORT?" & Path.GetFileName(str), MELRANEX_IDENTITY_SB)
+                        objipc.clsSendAddinsIPC.setAndSendMessage("IMPORT?" & System.IO.Path.GetFileName(str), MELRANEX_IDENTITY_SB)
                     Next str
                     If dsFile.Tables(0).Rows.Count = arrScanFilesImported.Count Then
                         blnStatusScan = True
@@ -1028,7 +1028,7 @@ Partial Public Class frmgdpict_scanner
                     If XtraMessageBox.Show(Message("A358"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Information) = Windows.Forms.DialogResult.Yes Then
                         ' Append mode works on a single document, so only the first FILEDETAILS
                         ' row is used.
-                        Dim strscanmstr As String = System.Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\" & Path.GetFileName(strScanFolderName & DtFlProf.Rows(0)("FILENAMEPATH").ToString())
+                        Dim strscanmstr As String = System.Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\" & System.IO.Path.GetFileName(strScanFolderName & DtFlProf.Rows(0)("FILENAMEPATH").ToString())
                         Dim blnExtwindexist As Boolean = False
                         Dim strextfilename As String = ""
                         Dim strexistext As String = strscanmstr
@@ -1037,7 +1037,7 @@ Partial Public Class frmgdpict_scanner
                             Dim intfcount As Integer = 0
                             While blnExtwindexist = True
                                 strexistext = strScanFolderName & DtFlProf.Rows(0)("FILENAMEPATH").ToString()
-                                strextfilename = System.Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\" & Path.GetFileNameWithoutExtension(Path.GetFileNameWithoutExtension(strexistext)) & "_" & intfcount & Path.GetExtension(strexistext)
+                                strextfilename = System.Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\" & System.IO.Path.GetFileNameWithoutExtension(System.IO.Path.GetFileNameWithoutExtension(strexistext)) & "_" & intfcount & System.IO.Path.GetExtension(strexistext)
                                 If System.IO.File.Exists(strextfilename) = True Then
                                     blnExtwindexist = True
                                 Else
@@ -1156,8 +1156,8 @@ Partial Public Class frmgdpict_scanner
                 DefaultCursorSB()
 
                 Dim ipc As New clsIPC
-                Dim s As String = Path.GetDirectoryName(strfolderid)
-                Dim si As String = Path.GetFileName(strfolderid)
+                Dim s As String = System.IO.Path.GetDirectoryName(strfolderid)
+                Dim si As String = System.IO.Path.GetFileName(strfolderid)
                 ' The message carries the folder part and the name part of strfolderid. Only a
                 ' reply starting with DVCI|1 clears the gallery and closes the form. Any other
                 ' reply leaves the scanned pages in place.

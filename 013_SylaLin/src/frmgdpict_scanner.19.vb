@@ -149,7 +149,7 @@ Partial Public Class frmgdpict_scanner
             rw("DOCNAME") = strDocName
             rw("ORDERID") = iDocucnt
             dsscan.Tables("MASTER").Rows.Add(rw)
-            group = CreateBlankDocument(rw("DOCID"), rw("DOCNAME"), rw("ORDERID"))
+            group = sylaLin.CreateBlankDocument(rw("DOCID"), rw("DOCNAME"), rw("ORDERID"))
 
             Dim strparntid As String
             ' A focused node whose PATH is "DV" takes strfolderid as the parent.
@@ -186,7 +186,7 @@ Partial Public Class frmgdpict_scanner
             ' gallery show the same text.
             rwprntdocObj(0)("DOCNAME") = rwprntdoc(0)("NAME").ToString
 
-            UpdateDocumentName(rwprntdocObj(0)("DOCID"), rwprntdocObj(0)("DOCNAME"))
+            sylaLin.UpdateDocumentName(rwprntdocObj(0)("DOCID"), rwprntdocObj(0)("DOCNAME"))
             ' When the driver's UI is hidden, the app applies brightness, paper size, resolution
             ' and mode itself and turns auto size off. When the UI is shown, the driver decides
             ' and auto size is on.
@@ -348,7 +348,7 @@ Partial Public Class frmgdpict_scanner
                                 rw("DOCNAME") = strDocName
                                 rw("ORDERID") = iDocucnt
                                 dsscan.Tables("MASTER").Rows.Add(rw)
-                                group = CreateBlankDocument(rw("DOCID"), rw("DOCNAME"), rw("ORDERID"))
+                                group = sylaLin.CreateBlankDocument(rw("DOCID"), rw("DOCNAME"), rw("ORDERID"))
                                 Dim strblnkprnt As String
                                 If trvLocation.FocusedNode("PATH") = "DV" Then
                                     strblnkprnt = strfolderid
@@ -370,7 +370,7 @@ Partial Public Class frmgdpict_scanner
                                     rwprnt(0)("NAME") = rwprnt(0)("NAME").ToString.Replace("♠", "")
                                 End If
                                 rwprntObj(0)("DOCNAME") = rwprnt(0)("NAME").ToString
-                                UpdateDocumentName(rwprntObj(0)("DOCID"), rwprntObj(0)("DOCNAME"))
+                                sylaLin.UpdateDocumentName(rwprntObj(0)("DOCID"), rwprntObj(0)("DOCNAME"))
                                 blnPageneeded1 = False
                                 blnPageneeded2 = False
                                 blnPageneeded = False
@@ -402,7 +402,7 @@ Partial Public Class frmgdpict_scanner
                                     rw("DOCNAME") = strDocName
                                     rw("ORDERID") = iDocucnt
                                     dsscan.Tables("MASTER").Rows.Add(rw)
-                                    group = CreateBlankDocument(rw("DOCID"), rw("DOCNAME"), rw("ORDERID"))
+                                    group = sylaLin.CreateBlankDocument(rw("DOCID"), rw("DOCNAME"), rw("ORDERID"))
                                     Dim strprntid As String
                                     If trvLocation.FocusedNode("PATH") = "DV" Then
                                         strprntid = strfolderid
@@ -425,7 +425,7 @@ Partial Public Class frmgdpict_scanner
 
                                     End If
                                     rwprntObj(0)("DOCNAME") = rwprnt(0)("NAME").ToString
-                                    UpdateDocumentName(rwprntObj(0)("DOCID"), rwprntObj(0)("DOCNAME"))
+                                    sylaLin.UpdateDocumentName(rwprntObj(0)("DOCID"), rwprntObj(0)("DOCNAME"))
 
                                 End If
 
@@ -560,7 +560,7 @@ Partial Public Class frmgdpict_scanner
                                     rw("ORDERID") = iDocucnt
                                     dsscan.Tables("MASTER").Rows.Add(rw)
 
-                                    group = CreateBlankDocument(rw("DOCID"), rw("DOCNAME"), rw("ORDERID"))
+                                    group = sylaLin.CreateBlankDocument(rw("DOCID"), rw("DOCNAME"), rw("ORDERID"))
                                     ' With the skip flag set, the separator page itself is not
                                     ' saved.
                                     If blnSkipBarcodeSeparator = True Then
@@ -592,7 +592,7 @@ Partial Public Class frmgdpict_scanner
                                     End If
                                     rwprntObj(0)("DOCNAME") = rwprnt(0)("NAME").ToString
 
-                                    UpdateDocumentName(rwprntObj(0)("DOCID"), rwprntObj(0)("DOCNAME"))
+                                    sylaLin.UpdateDocumentName(rwprntObj(0)("DOCID"), rwprntObj(0)("DOCNAME"))
 
                                 End If
                             End If
@@ -626,7 +626,7 @@ Partial Public Class frmgdpict_scanner
                                         rw("DOCNAME") = strDocName
                                         rw("ORDERID") = iDocucnt
                                         dsscan.Tables("MASTER").Rows.Add(rw)
-                                        group = CreateBlankDocument(rw("DOCID"), rw("DOCNAME"), rw("ORDERID"))
+                                        group = sylaLin.CreateBlankDocument(rw("DOCID"), rw("DOCNAME"), rw("ORDERID"))
                                         Dim strprnt As String
                                         If trvLocation.FocusedNode("PATH") = "DV" Then
                                             strprnt = strfolderid
@@ -651,7 +651,7 @@ Partial Public Class frmgdpict_scanner
                                             rwprnt(0)("NAME") = rwprnt(0)("NAME").ToString.Replace("♠", "")
                                         End If
                                         rwprntObj(0)("DOCNAME") = rwprnt(0)("NAME").ToString
-                                        UpdateDocumentName(rwprntObj(0)("DOCID"), rwprntObj(0)("DOCNAME"))
+                                        sylaLin.UpdateDocumentName(rwprntObj(0)("DOCID"), rwprntObj(0)("DOCNAME"))
 
                                     End If
                                 End If
@@ -929,7 +929,7 @@ Partial Public Class frmgdpict_scanner
                                     rw("ORDERID") = iDocucnt
                                     dsscan.Tables("MASTER").Rows.Add(rw)
 
-                                    group = CreateBlankDocument(rw("DOCID"), rw("DOCNAME"), rw("ORDERID"))
+                                    group = sylaLin.CreateBlankDocument(rw("DOCID"), rw("DOCNAME"), rw("ORDERID"))
                                     If blnSkipBarcodeSeparator = True Then
                                         blnpageskip = True
                                     Else
@@ -960,7 +960,7 @@ Partial Public Class frmgdpict_scanner
                                     End If
                                     rwprntObj(0)("DOCNAME") = rwprnt(0)("NAME").ToString
 
-                                    UpdateDocumentName(rwprntObj(0)("DOCID"), rwprntObj(0)("DOCNAME"))
+                                    sylaLin.UpdateDocumentName(rwprntObj(0)("DOCID"), rwprntObj(0)("DOCNAME"))
                                 End If
                             End If
 
@@ -1100,7 +1100,7 @@ Partial Public Class frmgdpict_scanner
                                     End If
                                     rwprntObj(0)("DOCNAME") = rwprnt(0)("NAME").ToString
 
-                                    UpdateDocumentName(rwprntObj(0)("DOCID"), rwprntObj(0)("DOCNAME"))
+                                    sylaLin.UpdateDocumentName(rwprntObj(0)("DOCID"), rwprntObj(0)("DOCNAME"))
                                 End If
 
                             Else
@@ -1185,7 +1185,7 @@ Partial Public Class frmgdpict_scanner
                                         If rwprnt(0)("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) Then rwprnt(0)("NAME") = rwprnt(0)("NAME").ToString.Remove(rwprnt(0)("NAME").ToString.Length - getExtension().Length).Replace("♠", "")
                                         rwprntObj(0)("DOCNAME") = rwprnt(0)("NAME").ToString.Replace("♠", "")
 
-                                        UpdateDocumentName(rwprntObj(0)("DOCID"), rwprntObj(0)("DOCNAME"))
+                                        sylaLin.UpdateDocumentName(rwprntObj(0)("DOCID"), rwprntObj(0)("DOCNAME"))
                                     End If
                                 End If
 
@@ -1238,7 +1238,7 @@ Partial Public Class frmgdpict_scanner
                                     rwprntObj(0)("DOCNAME") = rwprnt(0)("NAME").ToString
 
 
-                                    UpdateDocumentName(rwprntObj(0)("DOCID"), rwprntObj(0)("DOCNAME"))
+                                    sylaLin.UpdateDocumentName(rwprntObj(0)("DOCID"), rwprntObj(0)("DOCNAME"))
                                 End If
                             End If
 
@@ -1292,14 +1292,14 @@ Partial Public Class frmgdpict_scanner
                             Dim P As Object = (From s In dsscan.Tables("CHILD").AsEnumerable Select s("ORDERID")).Max
 
                             P = P + 1
-                            rw("PAGEID") = GetMaxPageId()
+                            rw("PAGEID") = sylaLin.GetMaxPageId()
                             rw("DOCID") = iDocucnt
                             rw("ORDERID") = P
                             rw("FILENAME") = strpath
                             dsscan.Tables("CHILD").Rows.Add(rw)
 
-                            AddPage(group, rw("PAGEID"), rw("DOCID"), rw("ORDERID"), rw("FILENAME"))
-                            SetTopRowIndex(-1)
+                            sylaLin.AddPage(group, rw("PAGEID"), rw("DOCID"), rw("ORDERID"), rw("FILENAME"))
+                            sylaLin.SetTopRowIndex(-1)
                             DVImport.MainModule.OptimizeMemory()
 
                         ElseIf chkSkpBlnkPg.Checked = True AndAlso oGdPictureImaging.IsBlank(m_imageid, spnBlnkPg.Value) Then

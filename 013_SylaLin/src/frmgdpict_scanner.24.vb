@@ -26,7 +26,7 @@ Partial Public Class frmgdpict_scanner
                 ' Reset before any dialog so a value from an earlier delete does not carry over.
                 blnDelete = False
                 If (IsFileFolderExist(arrFileFolderID(0))) Then
-                    If (FileFolderRight("", "", RIGHT.DELETE, arrFileFolderID(0).ToString(), Nothing)) Then
+                    If (FileFolderRight("", "", DVImport.MainModule.RIGHT.DELETE, arrFileFolderID(0).ToString(), Nothing)) Then
 
                         If IsDrawer(arrFileFolderID(0).ToString()) = True Then
                             ' A drawer that still has children is refused and flagged in
@@ -121,7 +121,7 @@ Partial Public Class frmgdpict_scanner
                         If IsCheckOut(IO.Path.GetFileName(trvLocation.FocusedNode("PATH"))) Then
                             Exit Sub
                         End If
-                        If FileFolderRight(trvLocation.FocusedNode("SEID"), trvLocation.FocusedNode("OWNERID"), RIGHT.DELETE, Nothing, Nothing) Then
+                        If FileFolderRight(trvLocation.FocusedNode("SEID"), trvLocation.FocusedNode("OWNERID"), DVImport.MainModule.RIGHT.DELETE, Nothing, Nothing) Then
                             blnRename_trvFillingLoc = True
                             strOldObjName = trvLocation.FocusedNode(0)
                             trvLocation.FocusedColumn = trvLocation.Columns("NAME")
@@ -148,7 +148,7 @@ Partial Public Class frmgdpict_scanner
             ' Tag prefix "DR" marks a drawer and "FD" a folder; other nodes get no new folder.
             ' Only folders are re-checked for existence.
             If trvLocation.FocusedNode.Tag.substring(0, 2) = "DR" Then
-                If FileFolderRight(trvLocation.FocusedNode("SEID"), trvLocation.FocusedNode("OWNERID"), RIGHT.ADDFOLDER, Nothing, Nothing) Then
+                If FileFolderRight(trvLocation.FocusedNode("SEID"), trvLocation.FocusedNode("OWNERID"), DVImport.MainModule.RIGHT.ADDFOLDER, Nothing, Nothing) Then
                     Dim dlg As New DVImport.frmNewfolder(trvLocation.FocusedNode("PATH"), "", False)
                     dlg.ShowDialog()
                     Dim strnewDrfolder As String = dlg.txtName.Text
@@ -171,7 +171,7 @@ Partial Public Class frmgdpict_scanner
                     XtraMessageBox.Show(Message("A44"), strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
                 Else
-                    If FileFolderRight(trvLocation.FocusedNode("SEID"), trvLocation.FocusedNode("OWNERID"), RIGHT.ADDFOLDER, Nothing, Nothing) Then
+                    If FileFolderRight(trvLocation.FocusedNode("SEID"), trvLocation.FocusedNode("OWNERID"), DVImport.MainModule.RIGHT.ADDFOLDER, Nothing, Nothing) Then
                         Dim dlg As New DVImport.frmNewfolder(trvLocation.FocusedNode("PATH"), "", False)
                         dlg.ShowDialog()
                         Dim strnewDrfolder As String = dlg.txtName.Text

@@ -150,7 +150,7 @@ Partial Public Class frmgdpict_scanner
                         dtMaster("DOCNAME") = strDocName
                         dtMaster("ORDERID") = iDocucnt
                         dsscan.Tables("MASTER").Rows.Add(dtMaster)
-                        Batgroup = CreateBlankDocument(dtMaster("DOCID"), dtMaster("DOCNAME"), dtMaster("ORDERID"))
+                        Batgroup = sylaLin.CreateBlankDocument(dtMaster("DOCID"), dtMaster("DOCNAME"), dtMaster("ORDERID"))
                         Dim strpath As String
                         ' A focused node whose PATH is "DV" stores to strfolderid. Any other
                         ' node's PATH is used directly.
@@ -182,7 +182,7 @@ Partial Public Class frmgdpict_scanner
                         ' MASTER DOCNAME is kept equal to the FILEDETAILS NAME before the
                         ' displayed name is refreshed.
                         strmasteridtemp(0).Item("DOCNAME") = strpropid(0).Item("NAME").ToString
-                        UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
+                        sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
                         blnBlankPage = False
                     End If
                 End If
@@ -209,7 +209,7 @@ Partial Public Class frmgdpict_scanner
                         dtMaster("DOCNAME") = strDocName
                         dtMaster("ORDERID") = iDocucnt
                         dsscan.Tables("MASTER").Rows.Add(dtMaster)
-                        Batgroup = CreateBlankDocument(dtMaster("DOCID"), dtMaster("DOCNAME"), dtMaster("ORDERID"))
+                        Batgroup = sylaLin.CreateBlankDocument(dtMaster("DOCID"), dtMaster("DOCNAME"), dtMaster("ORDERID"))
                         Dim strpath As String
                         If trvLocation.FocusedNode("PATH") = "DV" Then
                             strpath = strfolderid
@@ -230,7 +230,7 @@ Partial Public Class frmgdpict_scanner
                             strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Replace("♠", "")
                         End If
                         strmasteridtemp(0).Item("DOCNAME") = strpropid(0).Item("NAME").ToString
-                        UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
+                        sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
                     End If
                 End If
             ElseIf blnBrCode = True Then
@@ -373,7 +373,7 @@ Partial Public Class frmgdpict_scanner
                             dtMaster("DOCNAME") = strDocName
                             dtMaster("ORDERID") = iDocucnt
                             dsscan.Tables("MASTER").Rows.Add(dtMaster)
-                            Batgroup = CreateBlankDocument(dtMaster("DOCID"), dtMaster("DOCNAME"), dtMaster("ORDERID"))
+                            Batgroup = sylaLin.CreateBlankDocument(dtMaster("DOCID"), dtMaster("DOCNAME"), dtMaster("ORDERID"))
                             ' The new document group is already created, so a skipped separator
                             ' page leaves it to begin with the next saved page.
                             If blnSkipBarcodeSeparator Then
@@ -408,7 +408,7 @@ Partial Public Class frmgdpict_scanner
 
                             End If
                             strmasteridtemp(0).Item("DOCNAME") = strpropid(0).Item("NAME").ToString
-                            UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
+                            sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
 
                         End If
                         oGdPictureImaging.Barcode1DReaderClear()
@@ -444,7 +444,7 @@ Partial Public Class frmgdpict_scanner
                             dtMaster("DOCNAME") = strDocName
                             dtMaster("ORDERID") = iDocucnt
                             dsscan.Tables("MASTER").Rows.Add(dtMaster)
-                            Batgroup = CreateBlankDocument(dtMaster("DOCID"), dtMaster("DOCNAME"), dtMaster("ORDERID"))
+                            Batgroup = sylaLin.CreateBlankDocument(dtMaster("DOCID"), dtMaster("DOCNAME"), dtMaster("ORDERID"))
                             Dim strpath As String
                             If trvLocation.FocusedNode("PATH") = "DV" Then
                                 strpath = strfolderid
@@ -468,7 +468,7 @@ Partial Public Class frmgdpict_scanner
                             End If
 
                             strmasteridtemp(0).Item("DOCNAME") = strpropid(0).Item("NAME").ToString
-                            UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
+                            sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
                         End If
                     End If
                 End If
@@ -751,7 +751,7 @@ Partial Public Class frmgdpict_scanner
                         dtMaster("DOCNAME") = strDocName
                         dtMaster("ORDERID") = iDocucnt
                         dsscan.Tables("MASTER").Rows.Add(dtMaster)
-                        Batgroup = CreateBlankDocument(dtMaster("DOCID"), dtMaster("DOCNAME"), dtMaster("ORDERID"))
+                        Batgroup = sylaLin.CreateBlankDocument(dtMaster("DOCID"), dtMaster("DOCNAME"), dtMaster("ORDERID"))
                         If blnSkipBarcodeSeparator Then
                             blnSkipImage = True
                         Else
@@ -780,7 +780,7 @@ Partial Public Class frmgdpict_scanner
 
                         End If
                         strmasteridtemp(0).Item("DOCNAME") = strpropid(0).Item("NAME").ToString
-                        UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
+                        sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
 
                     End If
 
@@ -946,7 +946,7 @@ Partial Public Class frmgdpict_scanner
                             strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Replace("♠", "")
                         End If
                         strmasteridtemp(0).Item("DOCNAME") = strpropid(0).Item("NAME").ToString
-                        UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
+                        sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
                     Else
                         ' A new document with no value barcodes: properties without pass-on go
                         ' back to their defaults, and pass-on properties carry over from the
@@ -1007,7 +1007,7 @@ Partial Public Class frmgdpict_scanner
                             End If
 
                             strmasteridtemp(0).Item("DOCNAME") = strpropid(0).Item("NAME").ToString
-                            UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
+                            sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
                         End If
 
                     End If
@@ -1088,7 +1088,7 @@ Partial Public Class frmgdpict_scanner
                         End If
 
                         strmasteridtemp(0).Item("DOCNAME") = strpropid(0).Item("NAME").ToString.Replace("♠", "")
-                        UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
+                        sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
                     End If
 
 
@@ -1129,7 +1129,7 @@ Partial Public Class frmgdpict_scanner
 
 
                         strmasteridtemp(0).Item("DOCNAME") = strpropid(0).Item("NAME").ToString.Replace("♠", "")
-                        UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
+                        sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
 
                     End If
 

@@ -116,7 +116,7 @@ Partial Public Class frmgdpict_scanner
                     strDocName = setFileName()
                 End If
             Else
-                strDocName = Path.GetFileName(strfladrs)
+                strDocName = System.IO.Path.GetFileName(strfladrs)
             End If
 
             ireverse = 1 ' Backside scanning
