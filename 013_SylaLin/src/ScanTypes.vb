@@ -74,6 +74,8 @@ Partial Public Class frmgdpict_scanner
     Private blnScan As Boolean
     Private blnDelete As Boolean
     Private strscan_filename As String
+    ''' <summary>The saved folder searches, joined with "|" (SAVE_DTFOLDERSEARCH).</summary>
+    Private FolderSearch As String
     Private iScanner_LeftPanel_WD As Integer
     ''' <summary>The names of the documents that the last import filed.</summary>
     Private arrScanFilesImported As New ArrayList
@@ -103,4 +105,35 @@ Partial Public Class frmgdpict_scanner
         If blnmovedocposition Then sylaLin.MoveDocumentPosition(DVImageViewer.DVViewer.MoveTo.MovePrevious)
         NextDoc(False)
     End Sub
+End Class
+
+Partial Public Class frmgdpict_scanner
+    ''' <summary>
+    ''' The name of the next document by the scan job's file-name pattern (strDefFileNm, "{0}" the prefix and "{1}"
+    ''' the suffix, as the scan-job dialog builds it): prefix 0 none, 1 date, 2 counter, 3 user, 4 computer; suffix
+    ''' 0 date, 1 counter (at least four digits), 2 user, 3 computer. The counter goes up by one.
+    ''' </summary>
+    Private Function setFileName() As String
+        Dim d As String = Date.Now.ToString(DateFormats(If(idateformat >= 0 AndAlso idateformat < DateFormats.Length, idateformat, 0)))
+        Dim n As String = iflnmcntr.ToString
+        Dim pref As String = Choose(iprefix + 1, "", d, n, DVImport.MainModule.strUserId, Environment.MachineName)
+        Dim suff As String = Choose(isuffix + 1, d, n.PadLeft(If(n.Length >= 4, n.Length + 1, 4), "0"c), DVImport.MainModule.strUserId, Environment.MachineName)
+        iflnmcntr += 1
+        Return RemoveUnreadablechrs(String.Format(strDefFileNm, pref, suff))
+    End Function
+
+    ''' <summary>The scan-job dialog's date formats, by the index kept in DEF_FILE_NAME.</summary>
+    Private Shared ReadOnly DateFormats As String() = {"MM-dd-yy", "dd-MMM-yy", "yy-MM-dd", "MM-dd-yyyy", "MM-dd-yy_h.mm.ss tt", "dd-MMM-yy_hh.mm.ss tt", "yy-MM-dd_h.mm.ss tt", "MM-dd-yyyy_hh.mm.ss tt", "yyyy-MM-dd_hh.mm.ss tt", "yyyy-MM-dd_h.mm.ss tt", "yyyy-MM-dd_HH.mm.ss"}
+
+    ''' <summary>The default name of a new document: "Document" and its number.</summary>
+    Private Function setdefaultFileName() As String
+        Return My.Resources.Scanner_bstDoc_Caption & " " & iDocucnt
+    End Function
+
+    ''' <summary>The name typed in the file-name field (most recently used names), numbered after the first document.</summary>
+    Private Function setDefaultfilename_MruFlNm() As String
+        Dim name As String = RemoveUnreadablechrs(mrusim_filename.Text.Trim)
+        If name = "" Then Return setdefaultFileName()
+        Return If(dsscan.Tables("MASTER").Rows.Count = 0, name, name & "_" & dsscan.Tables("MASTER").Rows.Count)
+    End Function
 End Class
