@@ -137,3 +137,37 @@ Partial Public Class frmgdpict_scanner
         Return If(dsscan.Tables("MASTER").Rows.Count = 0, name, name & "_" & dsscan.Tables("MASTER").Rows.Count)
     End Function
 End Class
+
+Partial Public Class frmgdpict_scanner
+    ''' <summary>
+    ''' Keeps the scanned documents and pages (dsscan) as the next undo snapshot, Scannerxml_N.xml in the scanner
+    ''' folder; the change rows written after it name it (DSNAME).
+    ''' </summary>
+    Private Sub SerialiseDataset()
+        dscounter += 1
+        IO.Directory.CreateDirectory(strScanFolderName)
+        dsscan.WriteXml(strScanFolderName & "Scannerxml_" & dscounter & ".xml", XmlWriteMode.WriteSchema)
+        blnserialise = False
+    End Sub
+
+    ''' <summary>After an edit: a change is pending for the next snapshot and the last step is no longer an undo.</summary>
+    Private Sub SetBlns()
+        blnserialise = True
+        blnundoaction = False
+    End Sub
+
+    ''' <summary>Sets the brightness, contrast, gamma and colour trackers back to their middle without applying them.</summary>
+    Private Sub ResetTrackers()
+        blnupdatingTracker = True
+        For Each item As DevExpress.XtraBars.BarEditItem In {ttbarbrightness, ttBarContrast, ttbarGamma, ttbarRed, ttbargreen, ttbarblue}
+            If item IsNot Nothing Then item.EditValue = 0
+        Next
+        blnupdatingTracker = False
+    End Sub
+
+    ''' <summary>0 enables the page-editing commands and the filing panels, any other value disables them (as enable_disable_Ribbon).</summary>
+    Private Sub Enable_DisableAll(ByVal i As Short)
+        enable_disable_Ribbon(i)
+        PanelLeft.Enabled = (i = 0)
+    End Sub
+End Class
