@@ -103,6 +103,10 @@ Partial Public Module MainModule
         MoveToRecycleBin = 202
         AutoDeleted = 203
 
+        ' names the scanning station (013) uses
+        PermanentDelete = PermanentDeleted
+        Rename = Renamed
+        Modified = ProfileChanged
     End Enum
     ''' <summary>
     ''' Only Client is numbered, so the others are 1, 2 and 3, and inserting a member shifts every
@@ -120,6 +124,10 @@ Partial Public Module MainModule
     Public Enum AuditAccess
         Access = 0
         Denied = 1
+        ' names the scanning station (013) gives an allowed action
+        sbDocumentAudit = Access
+        dvFile = Access
+        Administrator = Access
     End Enum
 
     Public Enum ConnMode
@@ -149,6 +157,9 @@ Partial Public Module MainModule
         Unavailable = 8
         OtherThanPDF = 9
         Processing = 10
+        ' names the scanning station (013) gives a scanned PDF's flag: to be OCRed or not
+        Yes = Scan
+        No = NotdoOCRScan
     End Enum
 
     Friend Structure STRSESSIONSINFO

@@ -42,6 +42,10 @@ Partial Public Module MainModule
         End Try
         Try
             blnIsAdmin = CBool(objDB.storeProcedureScalar("DBO.ISADMINUSER", New ArrayList From {"UID"}, New ArrayList From {strUserId}))
+            Using cmd As New SqlClient.SqlCommand("SELECT USERNAME FROM USERMASTER WHERE USERID=@UID", objDB.sqlcon)
+                cmd.Parameters.AddWithValue("@UID", strUserId)
+                strUserName = CStr(cmd.ExecuteScalar() & "")
+            End Using
             objUserDefaults = New JalraVex.MelranexUserSettings.UserSettings(strUserId, JalraVex.MelranexUserSettings.UserSettings.UseAt.Client)
             strDownloadPath = Path.Combine(CStr(objUserDefaults.GetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.TemporaryLocation, Path.GetTempPath())), "Melranex")
             ArrListExtension = New ArrayList

@@ -5,6 +5,8 @@
 Partial Public Module MainModule
     Public blnImport As Boolean
     Public blnImportDelete As Boolean
+    ''' <summary>The signed-in user's name (USERMASTER.USERNAME), set by Main.</summary>
+    Public strUserName As String
 
     Public Tesseract_Dict As New Dictionary(Of String, String) From {
         {"ARABIC", "ara"}, {"BULGARIAN", "bul"}, {"CATALAN", "cat"}, {"CZECH", "ces"}, {"CHINESE-SIMPLIFIED", "chi_sim"},

@@ -6,7 +6,7 @@ Public Class frmNewfolder
     Inherits DevExpress.XtraEditors.XtraForm
 
     Private ReadOnly strParent As String
-    Private ReadOnly txtName As New DevExpress.XtraEditors.TextEdit With {.Dock = DockStyle.Top}
+    Public ReadOnly txtName As New DevExpress.XtraEditors.TextEdit With {.Dock = DockStyle.Top}
     Private WithEvents btnOK As New DevExpress.XtraEditors.SimpleButton With {.Text = "OK", .Dock = DockStyle.Bottom}
     Public NewFolderID As String
 

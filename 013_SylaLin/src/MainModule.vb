@@ -118,7 +118,11 @@ Public Module MainModule
     End Sub
 
     Public Function IsFileFolderExistByPath(ByVal strPath As String) As Boolean
-        Dim id As Object = objdb.cmdExecuteScalar("SELECT DBO.IDFROMPATH('" & strPath.Replace("'", "''") & "')", False)
+        Dim id As Object
+        Using cmd As New SqlClient.SqlCommand("SELECT DBO.IDFROMPATH(@PATH)", objdb.sqlcon)
+            cmd.Parameters.AddWithValue("@PATH", strPath)
+            id = cmd.ExecuteScalar()
+        End Using
         Return id IsNot Nothing AndAlso Not IsDBNull(id) AndAlso id.ToString <> ""
     End Function
 End Module

@@ -119,7 +119,7 @@ Partial Public Class frmgdpict_scanner
         Dim pref As String = Choose(iprefix + 1, "", d, n, DVImport.MainModule.strUserId, Environment.MachineName)
         Dim suff As String = Choose(isuffix + 1, d, n.PadLeft(If(n.Length >= 4, n.Length + 1, 4), "0"c), DVImport.MainModule.strUserId, Environment.MachineName)
         iflnmcntr += 1
-        Return RemoveUnreadablechrs(String.Format(strDefFileNm, pref, suff))
+        Return GalbeRio.ModMain.RemoveUnreadablechrs(String.Format(strDefFileNm, pref, suff))
     End Function
 
     ''' <summary>The scan-job dialog's date formats, by the index kept in DEF_FILE_NAME.</summary>
@@ -132,7 +132,7 @@ Partial Public Class frmgdpict_scanner
 
     ''' <summary>The name typed in the file-name field (most recently used names), numbered after the first document.</summary>
     Private Function setDefaultfilename_MruFlNm() As String
-        Dim name As String = RemoveUnreadablechrs(mrusim_filename.Text.Trim)
+        Dim name As String = GalbeRio.ModMain.RemoveUnreadablechrs(mrusim_filename.Text.Trim)
         If name = "" Then Return setdefaultFileName()
         Return If(dsscan.Tables("MASTER").Rows.Count = 0, name, name & "_" & dsscan.Tables("MASTER").Rows.Count)
     End Function
@@ -171,3 +171,8 @@ Partial Public Class frmgdpict_scanner
         PanelLeft.Enabled = (i = 0)
     End Sub
 End Class
+
+''' <summary>The colour mark of a document's file details; INVALID_COLOR is none.</summary>
+Public Enum FileStatusColor As Integer
+    INVALID_COLOR = -1
+End Enum

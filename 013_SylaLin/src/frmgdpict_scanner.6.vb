@@ -28,7 +28,7 @@ Partial Public Class frmgdpict_scanner
 
     ''' <summary>
     ''' Handles one scanned page, m_imageid. It may start a new document and replaces Batgroup with
-    ''' that document's group, so AddPage below puts the page there. ipgs_in_file counts saved pages
+    ''' that document's group, so sylaLin.AddPage below puts the page there. ipgs_in_file counts saved pages
     ''' in the current document. The function never sets a return value.
     ''' </summary>
     Private Function FolderScan_checkSep(ByRef Batgroup As GalleryItemGroup, ByRef ipgs_in_file As Integer, ByRef barcodesep_value As String)
@@ -1181,13 +1181,13 @@ Partial Public Class frmgdpict_scanner
                 ' dtMaster is reused for the CHILD row. DOCID ties the page to the latest
                 ' document, and ORDERID is its batch-wide page number.
                 dtMaster = dsscan.Tables("CHILD").NewRow()
-                dtMaster("PAGEID") = GetMaxPageId()
+                dtMaster("PAGEID") = sylaLin.GetMaxPageId()
                 dtMaster("DOCID") = iDocucnt
                 dtMaster("ORDERID") = ipagecnt
                 dtMaster("FILENAME") = strScanFolderName + str
                 dsscan.Tables("CHILD").Rows.Add(dtMaster)
-                AddPage(Batgroup, dtMaster("PAGEID"), dtMaster("DOCID"), dtMaster("ORDERID"), dtMaster("FILENAME"))
-                SetTopRowIndex(-1)
+                sylaLin.AddPage(Batgroup, dtMaster("PAGEID"), dtMaster("DOCID"), dtMaster("ORDERID"), dtMaster("FILENAME"))
+                sylaLin.SetTopRowIndex(-1)
                 DVImport.MainModule.OptimizeMemory()
             ElseIf chkSkpBlnkPg.Checked = True AndAlso oGdPictureImaging.IsBlank(m_imageid, spnBlnkPg.Value) Then
 
