@@ -17,6 +17,11 @@ Imports System.IO
 Public Class clsIPC
     Public EnableLocalSave As Boolean
     Public ReturnMessageIPC As String = ""
+    ''' <summary>The channel to the running client window (the scanning station tells it what it filed).</summary>
+    Public ReadOnly Property clsSendAddinsIPC As New clsSendIPC
+
+    Public Sub Dispose()
+    End Sub
 
     Public Sub MessageParse(ByVal strMessage As String)
         Dim arrMsg() As String = strMessage.Split("?"c)
@@ -86,5 +91,25 @@ Public Class clsIPC
                 RemoveCheckOutXML(strFileID)
                 ReturnMessageIPC = "DVUC|1|" & arrMsg(1)
         End Select
+    End Sub
+End Class
+
+''' <summary>
+''' Sends a message to the running client over its pipe (GalbeRio.ModMain.PipeName), with the sender's identity
+''' on the first line; with no client listening the message is dropped.
+''' </summary>
+Public Class clsSendIPC
+    Public Sub setAndSendMessage(ByVal strMessage As String, ByVal strIdentity As String)
+        Try
+            Using pipe As New IO.Pipes.NamedPipeClientStream(".", PipeName, IO.Pipes.PipeDirection.Out)
+                pipe.Connect(200)
+                Using w As New StreamWriter(pipe)
+                    w.WriteLine(strIdentity)
+                    w.WriteLine(strMessage)
+                End Using
+            End Using
+        Catch ex As Exception
+            WriteLog(ex.Message)
+        End Try
     End Sub
 End Class

@@ -6,7 +6,7 @@ Imports JalraVex
 ''' client's, set up by DVImport.MainModule.Main: the members here are that session under the names this program
 ''' reads, and the few values that are the station's own.
 ''' </summary>
-Public Module MainModule
+Partial Public Module MainModule
     ''' <summary>Separator of the fields of a barcode rule (SCAN_BARCODE.RULE).</summary>
     Public strseparator_2 As String = GalbeRio.ModMain.strProfile_Sep
     Public dsSecurityRight As DataSet

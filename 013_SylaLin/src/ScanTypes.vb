@@ -176,3 +176,39 @@ End Class
 Public Enum FileStatusColor As Integer
     INVALID_COLOR = -1
 End Enum
+
+Partial Public Class frmgdpict_scanner
+    ''' <summary>Shows the cleaned page of the post-scan thread in the thumbnail viewer (on the window's thread).</summary>
+    Private Sub changeThumbnail(ByVal psd As PostScanData)
+        sylaLin.UpdateImage(New ArrayList From {psd.ipgid})
+    End Sub
+
+    ''' <summary>0: the import buttons follow whether there are scanned documents; other values switch them off.</summary>
+    Private Sub enable_Disable_Import(ByVal i As Short)
+        Dim blnOn As Boolean = i = 0 AndAlso dsscan.Tables("MASTER").Rows.Count > 0
+        btnSimImport.Enabled = blnOn
+        btnImportSel.Enabled = blnOn
+    End Sub
+
+    ''' <summary>0 enables the commands of the page view (one page shown), other values disable them.</summary>
+    Private Sub Enable_Disable_Menus_Pageview(ByVal i As Short)
+        enable_disable_Ribbon(i)
+        enable_Disable_Import(i)
+    End Sub
+End Class
+
+Partial Public Module MainModule
+    ''' <summary>Whether a file (FL...) or a drawer or folder is in the recycle bin.</summary>
+    Public Function IsFileFolderDeleted(ByVal strFileFolderID As String) As Boolean
+        Dim sql As String = If(strFileFolderID.StartsWith("FL"), "SELECT COUNT(*) FROM CONTAINER WHERE FILEID=@ID AND FILEDELETEFLAG='Y'", "SELECT COUNT(*) FROM FOLDERSTRUCTURE WHERE FOLDERID=@ID AND FOLDERDELETEFLAG='Y'")
+        Using cmd As New SqlClient.SqlCommand(sql, objdb.sqlcon)
+            cmd.Parameters.AddWithValue("@ID", strFileFolderID)
+            Return CInt(cmd.ExecuteScalar()) > 0
+        End Using
+    End Function
+
+    ''' <summary>Whether the client session is up (the database the session opened), so scanned documents can be filed.</summary>
+    Public Function MelranexRunning() As Boolean
+        Return objdb IsNot Nothing AndAlso objdb.blnConOpen
+    End Function
+End Module

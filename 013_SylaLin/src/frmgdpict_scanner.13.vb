@@ -568,7 +568,7 @@ Partial Public Class frmgdpict_scanner
                 Dim objfl As New clsFile(Nothing, Nothing)
 
 
-                dsFile = Schema_dataset()
+                dsFile = Schema_dataset(objdb)
 
                 Dim fllist As Object
                 If sender Is btnSimImport Then
