@@ -212,3 +212,67 @@ Partial Public Module MainModule
         Return objdb IsNot Nothing AndAlso objdb.blnConOpen
     End Function
 End Module
+
+Partial Public Class frmgdpict_scanner
+    ''' <summary>"CHECKEDOUT" for a file checked out, else "" (a plain file), for the delete confirmation.</summary>
+    Private Function CheckDocState(ByVal strFileID As String) As String
+        Return If(DVImport.MainModule.IsCheckOut(strFileID), "CHECKEDOUT", "")
+    End Function
+
+    ''' <summary>The ADR templates the scan job separates by (its option: template ids, comma-separated).</summary>
+    Private Sub SetAdrtemplate()
+        arrAdrTmplt.Clear()
+        For Each s As String In CStr(strFlSepOption & "").Split(","c)
+            If IsNumeric(s) Then arrAdrTmplt.Add(CInt(s))
+        Next
+    End Sub
+
+    ''' <summary>The drawers under the repository's root node of the filing tree.</summary>
+    Private Sub Filldrawer_Batch(ByVal node As DevExpress.XtraTreeList.Nodes.TreeListNode)
+        FillTree_Batch(node, 1)
+    End Sub
+
+    ''' <summary>The folders under a drawer or folder node of the filing tree.</summary>
+    Private Sub FillFolder_Batch(ByVal node As DevExpress.XtraTreeList.Nodes.TreeListNode)
+        FillTree_Batch(node, 2)
+    End Sub
+
+    ' Children the user may list (SELECTDRFL), with their security rows kept for the rights checks. Node values:
+    ' folder name, path of ids, notes, security id, owner, icon; the Tag is the id.
+    Private Sub FillTree_Batch(ByVal node As DevExpress.XtraTreeList.Nodes.TreeListNode, ByVal intid As Short)
+        Dim ds As DataSet = objdb.storeProcedureDataset("SELECTDRFL", New ArrayList From {"INTID", "FLID", "UID"}, New ArrayList From {intid, If(intid = 1, "0", CStr(node.Tag)), DVImport.MainModule.strUserId})
+        If dsSecurityRight Is Nothing Then
+            dsSecurityRight = New DataSet
+            dsSecurityRight.Merge(SecurityTableSchema())
+        End If
+        ds.Tables(1).TableName = "SECURITY"
+        dsSecurityRight.Merge(ds.Tables(1))
+        trvLocation.BeginUnboundLoad()
+        For Each r As DataRow In ds.Tables(0).Rows
+            If Not FileFolderRight(r("SEID").ToString, r("OWNERID").ToString, DVImport.MainModule.RIGHT.LIST, r("FOLDERID").ToString) Then Continue For
+            Dim n As DevExpress.XtraTreeList.Nodes.TreeListNode = trvLocation.AppendNode(New Object() {r("DFNAME"), node("PATH") & "\" & r("FOLDERID").ToString, r("DFDESC"), r("SEID"), r("OWNERID"), r("ICONID")}, node)
+            n.Tag = r("FOLDERID").ToString
+            n.HasChildren = True
+        Next
+        trvLocation.EndUnboundLoad()
+    End Sub
+
+    ''' <summary>A small picture of a page file for the viewer (PNG bytes): an image file, or a PDF's first page.</summary>
+    Private Function CreateThumbnail_PDFX(ByVal page As Object, ByVal WT As Integer, ByVal HT As Integer, ByVal quality As Integer, ByVal path As String) As Byte()
+        Dim id As Integer
+        If path.ToUpper(Cl_En).EndsWith("PDF") Then
+            If gdPicPdf.LoadFromFile(path, False) <> GdPicture10.GdPictureStatus.OK Then Return Nothing
+            gdPicPdf.SelectPage(1)
+            id = gdPicPdf.RenderPageToGdPictureImage(72, False)
+            gdPicPdf.CloseDocument()
+        Else
+            id = oGdPictureImaging.CreateGdPictureImageFromFile(path)
+        End If
+        If id = 0 Then Return Nothing
+        Using bmp As Bitmap = oGdPictureImaging.GetBitmapFromGdPictureImage(id), thumb As New Bitmap(bmp, WT, HT), ms As New IO.MemoryStream
+            thumb.Save(ms, Imaging.ImageFormat.Png)
+            oGdPictureImaging.ReleaseGdPictureImage(id)
+            Return ms.ToArray
+        End Using
+    End Function
+End Class
