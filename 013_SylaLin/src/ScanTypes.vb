@@ -276,3 +276,48 @@ Partial Public Class frmgdpict_scanner
         End Using
     End Function
 End Class
+
+Partial Public Class frmgdpict_scanner
+    ''' <summary>The scan jobs (SCAN_SETTING) into dsScan_Setting: DTSCANSETTING keyed by SCAN_SETTING_ID, and the job's barcode tables.</summary>
+    Private Sub FillScanJobs()
+        Dim ds As New DataSet
+        objdb.cmdDataset("SELECT * FROM SCAN_SETTING ORDER BY SCANSETTINGNAME", ds, "DTSCANSETTING")
+        ds.Tables("DTSCANSETTING").PrimaryKey = New DataColumn() {ds.Tables("DTSCANSETTING").Columns("SCAN_SETTING_ID")}
+        For Each t As String In {"DTSCAN_BARCODE", "DTSCAN_BARCODEMAP"}
+            If dsScan_Setting.Tables.Contains(t) Then ds.Merge(dsScan_Setting.Tables(t)) Else ds.Tables.Add(t)
+        Next
+        dsScan_Setting = ds
+    End Sub
+
+    ''' <summary>Takes a scan job's settings (a SCAN_SETTING row) as the ones the next scan uses.</summary>
+    Private Sub SetScannerSettings(ByVal mode As String, ByVal dr As DataRow)
+        scansettingid = dr("SCAN_SETTING_ID").ToString
+        strscanfrom = dr("SCANFROM").ToString
+        strscanfrom_folderpath = dr("FOLDERPATH").ToString
+        strDefaultScanner = dr("SCANNER").ToString
+        strscanmode = dr("SCANMODE").ToString
+        strdpi = dr("QUALITY").ToString
+        strfileformat = dr("FILEFORMAT").ToString
+        strpapersize = dr("PAPERSIZE").ToString
+        strfilling_profile = dr("FILLING_PROFILE").ToString
+        strfilling_manual = dr("FILLING_MANUAL").ToString
+        intFlSepr = CInt(Val(dr("FILE_SEPTR").ToString))
+        strFlSepOption = dr("OPTION").ToString
+        blnfeeder = CBool(Val(dr("FEEDER").ToString))
+        blnScanUI = CBool(Val(dr("SCANUI").ToString))
+        blndelsrcfile = CBool(Val(dr("DELSRCFILE").ToString))
+        blnnewdocperfile = CBool(Val(dr("NEWDOCPERFILE").ToString))
+        blnedgefillup = CBool(Val(dr("EDGEFILLUP").ToString))
+        edgefillup_setting = dr("EDGEFILLUP_SETTING").ToString
+        blnpost_autodeskew = CBool(Val(dr("POST_AUTODESKEW").ToString))
+        dblBlnkPg = Val(dr("SKIPBLANKPAGETHRESH").ToString)
+        blnsetflnm = False
+        setFilename_afterscan(dr, mode)
+    End Sub
+
+    ''' <summary>After a rename in the filing tree: the renamed folder's parent (strName) is read again.</summary>
+    Private Sub EditHashTable(ByVal strName As String, ByVal blnRefresh As Boolean)
+        Dim node As DevExpress.XtraTreeList.Nodes.TreeListNode = trvLocation.FocusedNode?.ParentNode
+        If blnRefresh AndAlso node IsNot Nothing AndAlso CStr(node.Tag) = strName Then Refresh_trvFillingLoc(node)
+    End Sub
+End Class
