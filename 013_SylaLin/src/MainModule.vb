@@ -97,6 +97,17 @@ Partial Public Module MainModule
         Return dtSecurity
     End Function
 
+    ''' <summary>
+    ''' The scanning station's start: the client's session (009's Main: user, rights, settings, database), then the
+    ''' scanner window.
+    ''' </summary>
+    <STAThread()>
+    Public Sub Main()
+        Application.EnableVisualStyles()
+        DVImport.MainModule.Main(New String(0) {})
+        Application.Run(New frmgdpict_scanner(objdb))
+    End Sub
+
     Public Function Message(ByVal Tag As String) As String
         Return DVImport.MainModule.Message(Tag)
     End Function
