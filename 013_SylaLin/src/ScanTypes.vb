@@ -321,3 +321,42 @@ Partial Public Class frmgdpict_scanner
         If blnRefresh AndAlso node IsNot Nothing AndAlso CStr(node.Tag) = strName Then Refresh_trvFillingLoc(node)
     End Sub
 End Class
+
+Partial Public Class frmgdpict_scanner
+    ''' <summary>
+    ''' The window's start: the scanner folder, the scanned documents (MASTER: DOCID, DOCNAME, ORDERID) and pages
+    ''' (CHILD: PAGEID, DOCID, ORDERID, FILENAME) bound to the thumbnail viewer, the ADR table, the scan jobs with the
+    ''' user's default job, and the repository's root in the filing tree.
+    ''' </summary>
+    Private Sub frmgdpict_scanner_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+        Try
+            setFolders()
+            If Not dsscan.Tables.Contains("MASTER") Then
+                Dim m As DataTable = dsscan.Tables.Add("MASTER")
+                m.Columns.Add("DOCID", GetType(Integer)) : m.Columns.Add("DOCNAME") : m.Columns.Add("ORDERID", GetType(Double))
+                Dim c As DataTable = dsscan.Tables.Add("CHILD")
+                c.Columns.Add("PAGEID", GetType(Integer)) : c.Columns.Add("DOCID", GetType(Integer)) : c.Columns.Add("ORDERID", GetType(Double)) : c.Columns.Add("FILENAME")
+            End If
+            sylaLin.MasterTableName = "MASTER" : sylaLin.ChildTableName = "CHILD"
+            sylaLin.MasterTablePKName = "DOCID" : sylaLin.ChildTablePKName = "PAGEID"
+            sylaLin.DocFieldName = "DOCNAME" : sylaLin.DocOrderFieldName = "ORDERID"
+            sylaLin.PageOrderFieldName = "ORDERID" : sylaLin.FileNameFieldName = "FILENAME"
+            sylaLin.Databind(dsscan, True)
+            If dtADR.Columns.Count = 0 Then createTableADR()
+            FillScanJobs()
+            If dsScan_Setting.Tables(0).Rows.Count > 0 Then
+                Dim drr() As DataRow = dsScan_Setting.Tables(0).Select("SCAN_SETTING_ID='" & CStr(objUserDefaults.GetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.ScanSetting, Nothing) & "").Replace("'", "''") & "'")
+                SetScannerSettings("Batch", If(drr.Length > 0, drr(0), dsScan_Setting.Tables(0).Rows(0)))
+            End If
+            If trvLocation.Nodes.Count = 0 Then
+                Dim root As DevExpress.XtraTreeList.Nodes.TreeListNode = trvLocation.AppendNode(New Object() {My.Resources.Melranex_RootNode, "", "", "", "", 0}, CType(Nothing, DevExpress.XtraTreeList.Nodes.TreeListNode))
+                root.Tag = "DV"
+                Filldrawer_Batch(root)
+                root.Expanded = True
+            End If
+            enable_Disable_Import(0)
+        Catch ex As Exception
+            GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
+        End Try
+    End Sub
+End Class

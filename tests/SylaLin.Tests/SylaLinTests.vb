@@ -28,18 +28,24 @@ Public Class SylaLinTests
     ' The client's stored password is decrypted through the placeholder key, which gives no connection of its own:
     ' the test hands the session the connection the registry names, as 009's tests do.
     <Fact>
-    Public Sub TheStartOpensTheScannerWindowForTheSignedInUser()
+    Public Sub TheStartOpensTheScannerWindowWithTheRepositoryInItsFilingTree()
         DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
         JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
-        Dim shown As Boolean = False
+        Dim shown As Boolean = False, drawers As New List(Of String)
         Using b As New Boxes
             b.On(Of frmgdpict_scanner)(Sub(f)
                                            shown = f.Visible
+                                           Dim tree = CType(GetType(frmgdpict_scanner).GetProperty("trvLocation", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), DevExpress.XtraTreeList.TreeList)
+                                           For Each n As DevExpress.XtraTreeList.Nodes.TreeListNode In tree.Nodes(0).Nodes
+                                               drawers.Add(n.GetDisplayText(0))
+                                           Next
                                            f.Close()
                                        End Sub)
             MainModule.Main()
         End Using
         Assert.True(shown)
+        ' the filing tree lists the repository's cabinets under its root
+        Assert.Equal({"Main"}, drawers.ToArray)
         Assert.Equal("UR0001", DVImport.MainModule.strUserId)
         Assert.Equal("admin", DVImport.MainModule.strUserName)
     End Sub
