@@ -360,3 +360,13 @@ Partial Public Class frmgdpict_scanner
         End Try
     End Sub
 End Class
+
+Partial Public Class frmgdpict_scanner
+    ''' <summary>Scan: by the scan job, from the scanner (batch scan with its document separation) or from its folder.</summary>
+    Private Sub btnScan_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnScan.Click
+        If trvLocation.FocusedNode Is Nothing AndAlso trvLocation.Nodes.Count > 0 Then trvLocation.FocusedNode = trvLocation.Nodes(0)
+        blnscanstart = True
+        BatchScan()
+        blnscanstart = False
+    End Sub
+End Class

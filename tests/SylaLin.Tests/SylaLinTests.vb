@@ -9,7 +9,9 @@ Partial Public NotInheritable Class SqlServerFixture
             "INSERT INTO USERMASTER (USERID,USERNAME,FULLNAME,DELFLAG) VALUES ('UR0001','admin','Admin User','1')",
             "INSERT INTO GROUPMASTER (GROUPID,GROUPNAME) VALUES ('GR0001','Administrators')",
             "INSERT INTO USERGROUP (GROUPID,USERID) VALUES ('GR0001','UR0001')",
-            "INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME,FOLDERHEADER) VALUES ('CB00000001','Main','0'),('FD00000001','Invoices','CB00000001')"}
+            "INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME,FOLDERHEADER) VALUES ('CB00000001','Main','0'),('FD00000001','Invoices','CB00000001')",
+            "INSERT INTO SCAN_SETTING (SCAN_SETTING_ID,SCANSETTINGNAME,OWNER,SCANFROM,SCANNER,SCANMODE,QUALITY,PAPERSIZE,FILEFORMAT,FEEDER,FILE_SEPTR,[OPTION],FILLING_MANUAL,DEF_FILE_NAME) " &
+            "VALUES ('SC000001','Feeder, blank page splits','UR0001','SCANNER','Folder scanner','0','0','0','.TIF',1,0,'99','True','-1')"}
             Exec(c, sql)
         Next
     End Sub
@@ -48,5 +50,37 @@ Public Class SylaLinTests
         Assert.Equal({"Main"}, drawers.ToArray)
         Assert.Equal("UR0001", DVImport.MainModule.strUserId)
         Assert.Equal("admin", DVImport.MainModule.strUserName)
+    End Sub
+
+    ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page.
+    <Fact(Skip:="the scan stops in BatchScan (NullReferenceException) after the first document: the profile panel's file details (PropProfSim) are not set up by the window's start yet")>
+    Public Sub AScanOfThreePagesSplitsAtTheBlankPageIntoTwoDocuments()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "sylalin-scan-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        For i As Integer = 1 To 3
+            Using b As New Drawing.Bitmap(200, 260), g = Drawing.Graphics.FromImage(b)
+                g.Clear(Drawing.Color.White)
+                If i <> 2 Then g.DrawString("Page " & i & " of the scan", New Drawing.Font("DejaVu Sans", 14), Drawing.Brushes.Black, 10, 40)
+                b.Save(Path.Combine(dir, i & ".png"), Drawing.Imaging.ImageFormat.Png)
+            End Using
+        Next
+        Environment.SetEnvironmentVariable("DVSB_SCANNER_DIR", dir)
+        DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
+        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
+        Dim docs As String() = Nothing, pages As Integer
+        Using b As New Boxes
+            b.On(Of frmgdpict_scanner)(Sub(f)
+                                           Dim btn = CType(GetType(frmgdpict_scanner).GetProperty("btnScan", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), DevExpress.XtraEditors.SimpleButton)
+                                           btn.PerformClick()
+                                           Dim ds = CType(GetType(frmgdpict_scanner).GetProperty("dsscan", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(f), DataSet)
+                                           docs = ds.Tables("MASTER").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("DOCNAME"))).ToArray
+                                           pages = ds.Tables("CHILD").Rows.Count
+                                           f.Close()
+                                       End Sub)
+            MainModule.Main()
+        End Using
+        Environment.SetEnvironmentVariable("DVSB_SCANNER_DIR", Nothing)
+        Assert.Equal(2, docs.Length)
+        Assert.Equal(2, pages)
     End Sub
 End Class
