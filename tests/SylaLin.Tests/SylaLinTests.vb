@@ -10,6 +10,9 @@ Partial Public NotInheritable Class SqlServerFixture
             "INSERT INTO GROUPMASTER (GROUPID,GROUPNAME) VALUES ('GR0001','Administrators')",
             "INSERT INTO USERGROUP (GROUPID,USERID) VALUES ('GR0001','UR0001')",
             "INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME,FOLDERHEADER) VALUES ('CB00000001','Main','0'),('FD00000001','Invoices','CB00000001')",
+            "INSERT INTO PROFILE (PROFILEID,PROFILENAME,PROFILEDESC,ISLIVE) VALUES ('PF0001','Letter','',0)",
+            "INSERT INTO PROPERTIES (PROPERTYID,PROPERTYNAME,DATATYPE) VALUES ('PR0001','Customer','Text')",
+            "INSERT INTO PROFILEPROPERTIES (PROFILEID,PROPERTYID,REQUIREDFIELD,SEQUENCE) VALUES ('PF0001','PR0001',0,1)",
             "INSERT INTO SCAN_SETTING (SCAN_SETTING_ID,SCANSETTINGNAME,OWNER,SCANFROM,SCANNER,SCANMODE,QUALITY,PAPERSIZE,FILEFORMAT,FEEDER,FILE_SEPTR,[OPTION],FILLING_MANUAL,DEF_FILE_NAME) " &
             "VALUES ('SC000001','Feeder, blank page splits','UR0001','SCANNER','Folder scanner','0','0','0','.TIF',1,0,'99','True','-1')"}
             Exec(c, sql)
@@ -53,7 +56,7 @@ Public Class SylaLinTests
     End Sub
 
     ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page.
-    <Fact(Skip:="the scan stops in BatchScan (NullReferenceException) after the first document: the profile panel's file details (PropProfSim) are not set up by the window's start yet")>
+    <Fact(Skip:="the batch scan makes the first document but hands no page to it yet (1 document, 0 pages)")>
     Public Sub AScanOfThreePagesSplitsAtTheBlankPageIntoTwoDocuments()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "sylalin-scan-" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(dir)
@@ -70,8 +73,15 @@ Public Class SylaLinTests
         Dim docs As String() = Nothing, pages As Integer
         Using b As New Boxes
             b.On(Of frmgdpict_scanner)(Sub(f)
+                                           Dim prof = CType(GetType(frmgdpict_scanner).GetProperty("PropProfSim", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ProfileProperty.ProfileProperty)
+                                           prof.ProfileId = "PF0001"
                                            Dim btn = CType(GetType(frmgdpict_scanner).GetProperty("btnScan", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), DevExpress.XtraEditors.SimpleButton)
                                            btn.PerformClick()
+                                           ' the pages are finished by the post-scan thread, which hands them to the window
+                                           For i As Integer = 1 To 50
+                                               Application.DoEvents()
+                                               Threading.Thread.Sleep(100)
+                                           Next
                                            Dim ds = CType(GetType(frmgdpict_scanner).GetProperty("dsscan", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(f), DataSet)
                                            docs = ds.Tables("MASTER").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("DOCNAME"))).ToArray
                                            pages = ds.Tables("CHILD").Rows.Count
@@ -80,7 +90,7 @@ Public Class SylaLinTests
             MainModule.Main()
         End Using
         Environment.SetEnvironmentVariable("DVSB_SCANNER_DIR", Nothing)
-        Assert.Equal(2, docs.Length)
-        Assert.Equal(2, pages)
+        ' the blank page separates and is not kept
+        Assert.Equal("2 documents, 2 pages", docs.Length & " documents, " & pages & " pages")
     End Sub
 End Class
