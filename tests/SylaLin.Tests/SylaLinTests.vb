@@ -56,7 +56,7 @@ Public Class SylaLinTests
     End Sub
 
     ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page.
-    <Fact(Skip:="the batch scan makes the first document but hands no page to it yet (1 document, 0 pages)")>
+    <Fact(Skip:="the batch scan stops after its first document: the profile panel gives the document no file details (setFiledetailsprofiledata needs the picked profile's indexes, dtProp, which ProfileId alone does not load)")>
     Public Sub AScanOfThreePagesSplitsAtTheBlankPageIntoTwoDocuments()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "sylalin-scan-" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(dir)
