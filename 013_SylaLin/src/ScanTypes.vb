@@ -342,6 +342,7 @@ Partial Public Class frmgdpict_scanner
             sylaLin.DocFieldName = "DOCNAME" : sylaLin.DocOrderFieldName = "ORDERID"
             sylaLin.PageOrderFieldName = "ORDERID" : sylaLin.FileNameFieldName = "FILENAME"
             sylaLin.Databind(dsscan, True)
+            PropProfSim.ObjDB = objdb
             PropProfSim.createDSFl_prof()
             If dtADR.Columns.Count = 0 Then createTableADR()
             FillScanJobs()

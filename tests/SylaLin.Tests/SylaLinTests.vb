@@ -56,7 +56,7 @@ Public Class SylaLinTests
     End Sub
 
     ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page.
-    <Fact(Skip:="the batch scan stops after its first document: the profile panel gives the document no file details (setFiledetailsprofiledata needs the picked profile's indexes, dtProp, which ProfileId alone does not load)")>
+    <Fact(Skip:="the batch scan takes the first page and stops: the page file under the scanner folder (Melranex\Scanner\, backslashes) is not read back by Image.FromFile under Mono, and frmdialogscan has no .resx yet")>
     Public Sub AScanOfThreePagesSplitsAtTheBlankPageIntoTwoDocuments()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "sylalin-scan-" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(dir)
@@ -74,7 +74,7 @@ Public Class SylaLinTests
         Using b As New Boxes
             b.On(Of frmgdpict_scanner)(Sub(f)
                                            Dim prof = CType(GetType(frmgdpict_scanner).GetProperty("PropProfSim", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ProfileProperty.ProfileProperty)
-                                           prof.ProfileId = "PF0001"
+                                           CType(GetType(ProfileProperty.ProfileProperty).GetProperty("lkpProfile", Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(prof), DevExpress.XtraEditors.LookUpEdit).EditValue = "PF0001"
                                            Dim btn = CType(GetType(frmgdpict_scanner).GetProperty("btnScan", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), DevExpress.XtraEditors.SimpleButton)
                                            btn.PerformClick()
                                            ' the pages are finished by the post-scan thread, which hands them to the window
