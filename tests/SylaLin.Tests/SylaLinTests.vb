@@ -1,0 +1,96 @@
+Imports System.Data.SqlClient
+Imports Microsoft.Win32
+Imports SylaLin
+
+' An administrator, a cabinet with a folder, and the client's settings of the administrator.
+Partial Public NotInheritable Class SqlServerFixture
+    Private Sub Seed(ByVal c As SqlConnection)
+        For Each sql As String In {
+            "INSERT INTO USERMASTER (USERID,USERNAME,FULLNAME,DELFLAG) VALUES ('UR0001','admin','Admin User','1')",
+            "INSERT INTO GROUPMASTER (GROUPID,GROUPNAME) VALUES ('GR0001','Administrators')",
+            "INSERT INTO USERGROUP (GROUPID,USERID) VALUES ('GR0001','UR0001')",
+            "INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME,FOLDERHEADER) VALUES ('CB00000001','Main','0'),('FD00000001','Invoices','CB00000001')",
+            "INSERT INTO PROFILE (PROFILEID,PROFILENAME,PROFILEDESC,ISLIVE) VALUES ('PF0001','Letter','',0)",
+            "INSERT INTO PROPERTIES (PROPERTYID,PROPERTYNAME,DATATYPE) VALUES ('PR0001','Customer','Text')",
+            "INSERT INTO PROFILEPROPERTIES (PROFILEID,PROPERTYID,REQUIREDFIELD,SEQUENCE) VALUES ('PF0001','PR0001',0,1)",
+            "INSERT INTO SCAN_SETTING (SCAN_SETTING_ID,SCANSETTINGNAME,OWNER,SCANFROM,SCANNER,SCANMODE,QUALITY,PAPERSIZE,FILEFORMAT,FEEDER,FILE_SEPTR,[OPTION],FILLING_MANUAL,DEF_FILE_NAME) " &
+            "VALUES ('SC000001','Feeder, blank page splits','UR0001','SCANNER','Folder scanner','0','0','0','.TIF',1,0,'99','True','-1')"}
+            Exec(c, sql)
+        Next
+    End Sub
+
+    Private Sub Started()
+        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "SYSLG", "UR0001")
+        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "SQLINSTANCENAME", "127.0.0.1," & Port)
+        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "DBNAME", "DVSB")
+        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "LNCULTURE", "en-US")
+    End Sub
+End Class
+
+''' <summary>The scanning station (SylaLin.exe) from its start.</summary>
+<Collection("db")>
+Public Class SylaLinTests
+    ' The client's stored password is decrypted through the placeholder key, which gives no connection of its own:
+    ' the test hands the session the connection the registry names, as 009's tests do.
+    <Fact>
+    Public Sub TheStartOpensTheScannerWindowWithTheRepositoryInItsFilingTree()
+        DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
+        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
+        Dim shown As Boolean = False, drawers As New List(Of String)
+        Using b As New Boxes
+            b.On(Of frmgdpict_scanner)(Sub(f)
+                                           shown = f.Visible
+                                           Dim tree = CType(GetType(frmgdpict_scanner).GetProperty("trvLocation", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), DevExpress.XtraTreeList.TreeList)
+                                           For Each n As DevExpress.XtraTreeList.Nodes.TreeListNode In tree.Nodes(0).Nodes
+                                               drawers.Add(n.GetDisplayText(0))
+                                           Next
+                                           f.Close()
+                                       End Sub)
+            MainModule.Main()
+        End Using
+        Assert.True(shown)
+        ' the filing tree lists the repository's cabinets under its root
+        Assert.Equal({"Main"}, drawers.ToArray)
+        Assert.Equal("UR0001", DVImport.MainModule.strUserId)
+        Assert.Equal("admin", DVImport.MainModule.strUserName)
+    End Sub
+
+    ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page.
+    <Fact(Skip:="the batch scan takes the first page and does not finish: the page file under the scanner folder (Melranex\Scanner\, backslashes) is not read back by Image.FromFile under Mono, and the run then waits")>
+    Public Sub AScanOfThreePagesSplitsAtTheBlankPageIntoTwoDocuments()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "sylalin-scan-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        For i As Integer = 1 To 3
+            Using b As New Drawing.Bitmap(200, 260), g = Drawing.Graphics.FromImage(b)
+                g.Clear(Drawing.Color.White)
+                If i <> 2 Then g.DrawString("Page " & i & " of the scan", New Drawing.Font("DejaVu Sans", 14), Drawing.Brushes.Black, 10, 40)
+                b.Save(Path.Combine(dir, i & ".png"), Drawing.Imaging.ImageFormat.Png)
+            End Using
+        Next
+        Environment.SetEnvironmentVariable("DVSB_SCANNER_DIR", dir)
+        DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
+        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
+        Dim docs As String() = Nothing, pages As Integer
+        Using b As New Boxes
+            b.On(Of frmgdpict_scanner)(Sub(f)
+                                           Dim prof = CType(GetType(frmgdpict_scanner).GetProperty("PropProfSim", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ProfileProperty.ProfileProperty)
+                                           CType(GetType(ProfileProperty.ProfileProperty).GetProperty("lkpProfile", Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(prof), DevExpress.XtraEditors.LookUpEdit).EditValue = "PF0001"
+                                           Dim btn = CType(GetType(frmgdpict_scanner).GetProperty("btnScan", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), DevExpress.XtraEditors.SimpleButton)
+                                           btn.PerformClick()
+                                           ' the pages are finished by the post-scan thread, which hands them to the window
+                                           For i As Integer = 1 To 50
+                                               Application.DoEvents()
+                                               Threading.Thread.Sleep(100)
+                                           Next
+                                           Dim ds = CType(GetType(frmgdpict_scanner).GetProperty("dsscan", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(f), DataSet)
+                                           docs = ds.Tables("MASTER").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("DOCNAME"))).ToArray
+                                           pages = ds.Tables("CHILD").Rows.Count
+                                           f.Close()
+                                       End Sub)
+            MainModule.Main()
+        End Using
+        Environment.SetEnvironmentVariable("DVSB_SCANNER_DIR", Nothing)
+        ' the blank page separates and is not kept
+        Assert.Equal("2 documents, 2 pages", docs.Length & " documents, " & pages & " pages")
+    End Sub
+End Class
