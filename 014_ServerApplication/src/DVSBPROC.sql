@@ -2880,7 +2880,8 @@ END
 
 GO
 -- INTID 1 adds a job (EMAILCAPTUREID NULL), 2 updates EMAILCAPTUREID, 3 deletes it. The rules come as lists, item N of
--- each belonging to rule N: RULECAPTUREIDLIST (ids ended by commas, 0 for a new rule), names and the other single
+-- each belonging to rule N: RULECAPTUREIDLIST (ids ended by commas, 0 for a new rule; the rules are written anew into
+-- EMAILCAPTURERULEFILLING, EMAILCAPTURERULES and EMAILCAPTUREFILLING, as 047 reads them), names and the other single
 -- values ended by ♠ (the locations and EMBEDDEDATTACHMENT by commas), the criteria as one ♠-list per rule ended by
 -- ♣, the index ids as one comma list per rule ended by ♠ and their values as one ♠-list per rule ended by a comma.
 CREATE PROCEDURE UPDATE_EMAILCAPTURE @INTID INT, @EMAILCAPTUREID INT = NULL, @CAPTURENAME NVARCHAR(255) = NULL,
