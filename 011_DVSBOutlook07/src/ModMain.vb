@@ -142,4 +142,9 @@ Module ModMain
     End Function
 
 
+    ''' <summary>Whether the user is an administrator (the ISADMINUSER function 009's session asks too).</summary>
+    Public Function IsUserAdmin(ByVal strUser As String) As Boolean
+        Return CBool(DVImport.MainModule.objDB.storeProcedureScalar("DBO.ISADMINUSER", New ArrayList From {"UID"}, New ArrayList From {strUser}))
+    End Function
+
 End Module

@@ -1570,3 +1570,13 @@ CREATE TABLE CABINETRESTRICTION (
     TEMPLATEID VARCHAR(10) NOT NULL
 )
 GO
+-- Outlook add-in 011's ignore list: senders (an address or a domain) whose mails are not saved; VISIBILITY 1 is
+-- the user's own entry, 0 shared with all users.
+CREATE TABLE OUTLOOK_IGNORELIST (
+    KEYID INT IDENTITY(1,1) NOT NULL PRIMARY KEY,
+    USERID CHAR(6) NOT NULL,
+    EMAILNAME NVARCHAR(255) NULL,
+    EMAILID NVARCHAR(255) NOT NULL,
+    VISIBILITY BIT NOT NULL DEFAULT 1
+)
+GO

@@ -75,7 +75,9 @@ namespace Microsoft.Office.Tools
 
         public static T Load<T>(object application) where T : AddInBase
         {
-            return (T)Activator.CreateInstance(typeof(T), new Factory(), new Services(application));
+            // The add-in's constructor names its host's factory (Outlook's for an Outlook add-in).
+            var factory = typeof(T).GetConstructors()[0].GetParameters()[0].ParameterType;
+            return (T)Activator.CreateInstance(typeof(T), Activator.CreateInstance(factory), new Services(application));
         }
         public static void Start(AddInBase addin) { addin.HostStart(); }
         public static void Shutdown(AddInBase addin) { addin.HostShutdown(); }
