@@ -1,0 +1,36 @@
+Imports System.Data.SqlClient
+Imports Microsoft.Win32
+
+' The rows of this project's tests (the fixture itself: ../Shared/SqlServerFixture.vb): an administrator and a user,
+' a cabinet with a folder and a profile; the client's settings of the administrator, logged in (LIn), and a process
+' named as the client (dvClient), which the add-in asks for before each job.
+Partial Public NotInheritable Class SqlServerFixture
+    Private client As Diagnostics.Process
+
+    Private Sub Seed(ByVal c As SqlConnection)
+        For Each sql As String In {
+            "INSERT INTO USERMASTER (USERID,USERNAME,FULLNAME,DELFLAG) VALUES ('UR0001','admin','Admin User','1'),('UR0002','mia','Mia','1')",
+            "INSERT INTO GROUPMASTER (GROUPID,GROUPNAME) VALUES ('GR0001','Administrators')",
+            "INSERT INTO USERGROUP (GROUPID,USERID) VALUES ('GR0001','UR0001')",
+            "INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME,FOLDERHEADER) VALUES ('CB00000001','Main','0'),('FD00000001','Letters','CB00000001')",
+            "INSERT INTO PROFILE (PROFILEID,PROFILENAME) VALUES ('PR0001','General')"}
+            Exec(c, sql)
+        Next
+    End Sub
+
+    Private Sub Started()
+        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "SYSLG", "UR0001")
+        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "SQLINSTANCENAME", "127.0.0.1," & Port)
+        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "DBNAME", "DVSB")
+        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "LNCULTURE", "en-US")
+        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "LIn", "True")
+        Dim exe As String = IO.Path.Combine(data, "dvClient")
+        IO.Directory.CreateDirectory(data)
+        IO.File.Copy("/bin/sleep", exe, True)
+        client = Diagnostics.Process.Start(exe, "3600")
+    End Sub
+
+    Private Sub Stopping()
+        client.Kill()
+    End Sub
+End Class
