@@ -62,6 +62,15 @@ Module UserPart
         If dt.Rows.Count = 0 Then Console.WriteLine(callback & ": not in the repository")
     End Sub
 
+    ' Whether a file of the name is in the repository (Outlook's attachments, filed beside the mail).
+    Sub PrintFile(ByVal label As String, ByVal name As String)
+        Using c As New SqlClient.SqlConnection(strConn), cmd As New SqlClient.SqlCommand("SELECT COUNT(*) FROM CONTAINER WHERE FILENAME = @N", c)
+            c.Open()
+            cmd.Parameters.AddWithValue("@N", name)
+            Console.WriteLine(label & " " & name & ": " & cmd.ExecuteScalar().ToString & " in the repository")
+        End Using
+    End Sub
+
     Private Sub Answer(sender As Object, e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
             If Not f.Visible OrElse done.Contains(f) Then Continue For

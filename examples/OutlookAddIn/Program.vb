@@ -20,11 +20,7 @@ Module Program
             ribbon.Click(callback)
             UserPart.PrintRow(callback)
             For Each a As Outlook.Attachment In mail.Attachments
-                Using c As New SqlClient.SqlConnection(JalraVex.mainmodule.ConnectionString), cmd As New SqlClient.SqlCommand("SELECT COUNT(*) FROM CONTAINER WHERE FILENAME = @N", c)
-                    c.Open()
-                    cmd.Parameters.AddWithValue("@N", a.FileName)
-                    Console.WriteLine("  attachment " & a.FileName & ": " & cmd.ExecuteScalar().ToString & " in the repository")
-                End Using
+                UserPart.PrintFile("  attachment", a.FileName)
             Next
         Next
         AddInHost.Shutdown(addin)
