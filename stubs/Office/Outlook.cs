@@ -14,9 +14,18 @@ namespace Microsoft.Office.Interop.Outlook
 
     public delegate void InspectorsEvents_NewInspectorEventHandler(Inspector Inspector);
     public delegate void ExplorerEvents_10_SelectionChangeEventHandler();
+    public delegate void ApplicationEvents_11_ItemSendEventHandler(object Item, ref bool Cancel);
 
     public class Application
     {
+        public event ApplicationEvents_11_ItemSendEventHandler ItemSend;
+        /// <summary>Raised by a mail's Send; true when a handler cancelled the sending.</summary>
+        internal bool Sending(MailItem m)
+        {
+            bool cancel = false;
+            if (ItemSend != null) ItemSend(m, ref cancel);
+            return cancel;
+        }
         public Application() { Explorer = new Explorer(); Inspectors = new Inspectors(); }
         public string Version { get { return "16.0"; } }
         internal Explorer Explorer { get; private set; }
@@ -28,7 +37,7 @@ namespace Microsoft.Office.Interop.Outlook
         /// <summary>Opens a .msg or .eml file as a mail item and selects it in the explorer.</summary>
         public MailItem OpenMail(string path)
         {
-            var m = new MailItem(path);
+            var m = new MailItem(path) { App = this };
             Explorer.Selection.Set(m);
             return m;
         }
@@ -79,6 +88,7 @@ namespace Microsoft.Office.Interop.Outlook
             {
                 var m = MsgReader.Mime.Message.Load(new FileInfo(file));
                 Subject = m.Headers.Subject;
+                To = string.Join("; ", m.Headers.To.Select(a => a.Address));
                 SenderEmailAddress = m.Headers.From == null ? "" : m.Headers.From.Address;
                 SenderName = m.Headers.From == null ? "" : m.Headers.From.DisplayName;
                 foreach (var a in m.Attachments) Attachments.Put(a.FileName, a.Body);
@@ -88,13 +98,19 @@ namespace Microsoft.Office.Interop.Outlook
                 using (var m = new MsgReader.Outlook.Storage.Message(file))
                 {
                     Subject = m.Subject;
+                    To = m.GetEmailRecipients(MsgReader.Outlook.RecipientType.To, false, false);
                     SenderEmailAddress = m.Sender == null ? "" : m.Sender.Email;
                     SenderName = m.Sender == null ? "" : m.Sender.DisplayName;
                     foreach (var a in m.Attachments.OfType<MsgReader.Outlook.Storage.Attachment>()) Attachments.Put(a.FileName, a.Data);
                 }
             }
         }
+        internal Application App { get; set; }
         public string Subject { get; set; }
+        /// <summary>The recipients' addresses, separated by "; ".</summary>
+        public string To { get; set; }
+        /// <summary>Sends the mail: the application's ItemSend is raised first (nothing is sent here).</summary>
+        public bool Send() { return !App.Sending(this); }
         public string SenderEmailAddress { get; private set; }
         public string SenderName { get; private set; }
         public Attachments Attachments { get; private set; }

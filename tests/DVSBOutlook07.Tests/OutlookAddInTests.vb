@@ -32,9 +32,9 @@ Public Class OutlookAddInTests
     End Sub
 
     ' A mail from the sender with one attached text file, selected in the explorer.
-    Private Function Mail(ByVal from As String, ByVal subject As String) As Outlook.MailItem
+    Private Function Mail(ByVal from As String, ByVal subject As String, Optional ByVal [to] As String = "me@example.org") As Outlook.MailItem
         Dim p As String = Path.Combine(dir, "mail.eml")
-        File.WriteAllText(p, "From: Ann <" & from & ">" & vbCrLf & "To: me@example.org" & vbCrLf & "Subject: " & subject & vbCrLf &
+        File.WriteAllText(p, "From: Ann <" & from & ">" & vbCrLf & "To: " & [to] & vbCrLf & "Subject: " & subject & vbCrLf &
             "MIME-Version: 1.0" & vbCrLf & "Content-Type: multipart/mixed; boundary=""b1""" & vbCrLf & vbCrLf &
             "--b1" & vbCrLf & "Content-Type: text/plain" & vbCrLf & vbCrLf & "See the figures." & vbCrLf &
             "--b1" & vbCrLf & "Content-Type: text/plain; name=""figures.txt""" & vbCrLf & "Content-Disposition: attachment; filename=""figures.txt""" & vbCrLf & vbCrLf &
@@ -44,8 +44,13 @@ Public Class OutlookAddInTests
 
     ' A ribbon button whose job hands files to 009's import dialog, which files them into the folder picked.
     Private Function Import(ByVal button As String) As Boolean
+        Return Import(Sub() explorer.Click(button), Nothing)
+    End Function
+
+    Private Function Import(ByVal job As Action, ByVal more As Action(Of Boxes)) As Boolean
         Dim shown As Boolean = False
         Using bx As New Boxes
+            If more IsNot Nothing Then more(bx)
             bx.On(Of frmAddFileFolder)(Sub(f)
                                            shown = True
                                            Using b2 As New Boxes
@@ -59,7 +64,7 @@ Public Class OutlookAddInTests
                                            f.PropProf.ProfileId = "PR0001"
                                            f.cmdImport.PerformClick()
                                        End Sub)
-            explorer.Click(button)
+            job()
         End Using
         Return shown
     End Function
@@ -88,10 +93,24 @@ Public Class OutlookAddInTests
         SqlServerFixture.Scalar("DELETE FROM CONTAINER")
     End Sub
 
-    ' The options' ignore list: an entry added through frmIgnoreList and frmNewEmail (ADDEDITIGNORELIST); a mail
-    ' from that domain is then not saved.
+    ' A mail sent with the options' save-to-Melranex on: frmSavetoDV asks, Save files the mail.
     <Fact>
-    Public Sub IgnoreListedSenderIsNotSaved()
+    Public Sub SendingPromptsAndSavesTheMail()
+        MainModule.objUserDefaults.SetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.SaveToMelranexFlag, True)
+        Try
+            Dim m As Outlook.MailItem = Mail("me@example.org", "Offer", "bob@example.net")
+            Assert.True(Import(Sub() m.Send(), Sub(bx) bx.On(Of frmSavetoDV)(Sub(f) Boxes.Find(Of DevExpress.XtraEditors.SimpleButton)(f, "btnSave").PerformClick())))
+            Assert.NotNull(Document("Offer.msg"))
+        Finally
+            MainModule.objUserDefaults.SetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.SaveToMelranexFlag, False)
+            SqlServerFixture.Scalar("DELETE FROM CONTAINER")
+        End Try
+    End Sub
+
+    ' The ignore list: a domain added through the options (frmIgnoreList, frmNewEmail: ADDEDITIGNORELIST) and a
+    ' recipient added from the send prompt are not asked about again.
+    <Fact>
+    Public Sub IgnoreListedRecipientsAreNotPrompted()
         Using bx As New Boxes
             bx.On(Of frmOption)(Sub(f)
                                     Using b2 As New Boxes
@@ -113,10 +132,27 @@ Public Class OutlookAddInTests
             explorer.Click("cmdOptionTab")
         End Using
         Assert.Equal("spam.example", CStr(SqlServerFixture.Scalar("SELECT EMAILID FROM OUTLOOK_IGNORELIST WHERE USERID='UR0001'")))
-        Mail("offers@spam.example", "Offer")
-        Assert.False(Import("cmdSaveMailTab"))
-        Assert.Null(Document("Offer.msg"))
-        SqlServerFixture.Scalar("DELETE FROM OUTLOOK_IGNORELIST")
+        MainModule.objUserDefaults.SetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.SaveToMelranexFlag, True)
+        Try
+            Dim prompts As Integer = 0
+            Dim addToList As Action(Of Boxes) = Sub(bx) bx.On(Of frmSavetoDV)(Sub(f)
+                                                                                   prompts += 1
+                                                                                   Boxes.Find(Of DevExpress.XtraEditors.SimpleButton)(f, "btnAddIgnoreList").PerformClick()
+                                                                               End Sub)
+            Dim m As Outlook.MailItem = Mail("me@example.org", "Offer", "offers@spam.example")
+            Assert.False(Import(Sub() m.Send(), addToList))
+            Assert.Equal(0, prompts)
+            m = Mail("me@example.org", "Lunch", "bob@example.net")
+            Import(Sub() m.Send(), addToList)
+            Assert.Equal(1, prompts)
+            Assert.Equal(1, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM OUTLOOK_IGNORELIST WHERE EMAILID='bob@example.net'")))
+            Import(Sub() m.Send(), addToList)
+            Assert.Equal(1, prompts)
+            Assert.Null(Document("Lunch.msg"))
+        Finally
+            MainModule.objUserDefaults.SetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.SaveToMelranexFlag, False)
+            SqlServerFixture.Scalar("DELETE FROM OUTLOOK_IGNORELIST")
+        End Try
     End Sub
 
     ' The attachment types of the options: an attachment of another type is not saved.
