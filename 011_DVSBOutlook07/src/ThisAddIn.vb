@@ -54,7 +54,7 @@ Public NotInheritable Class ThisAddIn
         If TypeOf Inspector.CurrentItem Is Outlook.MailItem Then mailInspector = Inspector
     End Sub
 
-    ''' <summary>The selected mails as .msg files (those whose sender is on the ignore list skipped).</summary>
+    ''' <summary>The selected mails as .msg files.</summary>
     Public Sub SaveItemsToMelranex(ByVal lArray As ArrayList)
         SendToMelranex(SaveMails(lArray))
     End Sub
@@ -77,7 +77,7 @@ Public NotInheritable Class ThisAddIn
     Public Sub SaveEmailsandAttachments(ByVal lArray As ArrayList)
         Dim files As List(Of String) = SaveMails(lArray)
         For Each item As Object In lArray
-            If TypeOf item Is Outlook.MailItem AndAlso Not IsIgnored(item) Then files.AddRange(SaveAttachments(item, Nothing))
+            If TypeOf item Is Outlook.MailItem Then files.AddRange(SaveAttachments(item, Nothing))
         Next
         SendToMelranex(files)
     End Sub
@@ -103,7 +103,7 @@ Public NotInheritable Class ThisAddIn
     Private Function SaveMails(ByVal lArray As ArrayList) As List(Of String)
         Dim files As New List(Of String)
         For Each item As Object In lArray
-            If TypeOf item Is Outlook.MailItem AndAlso Not IsIgnored(item) Then
+            If TypeOf item Is Outlook.MailItem Then
                 Dim strFile As String = Path.Combine(TempFolder, changeString(item.Subject) & ".msg")
                 CType(item, Outlook.MailItem).SaveAs(strFile, Outlook.OlSaveAsType.olMSG)
                 files.Add(strFile)
@@ -127,15 +127,46 @@ Public NotInheritable Class ThisAddIn
         Return files
     End Function
 
-    ''' <summary>A sender on the user's or the shared ignore list (an address, or a domain entered as "@domain").</summary>
-    Private Function IsIgnored(ByVal mail As Outlook.MailItem) As Boolean
+    ''' <summary>
+    ''' A mail being sent, with the options' save-to-Melranex on and the prompt not turned off: frmSavetoDV asks
+    ''' whether to save it (Save files it, Add to ignore list puts its recipients on the user's ignore list), unless
+    ''' all its recipients are on the ignore list already.
+    ''' </summary>
+    Private Sub Application_ItemSend(ByVal Item As Object, ByRef Cancel As Boolean) Handles Application.ItemSend
+        Try
+            If Not TypeOf Item Is Outlook.MailItem Then Exit Sub
+            If Not CBool(objUserDefaults.GetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.SaveToMelranexFlag, False)) Then Exit Sub
+            If Not CBool(objUserDefaults.GetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.eAlert_OnSaving_Email, True)) Then Exit Sub
+            Dim mail As Outlook.MailItem = Item
+            Dim recipients() As String = If(mail.To, "").Split(";"c).Select(Function(r) r.Trim).Where(Function(r) r <> "").ToArray
+            If recipients.Length > 0 AndAlso recipients.All(AddressOf IsIgnored) Then Exit Sub
+            Using frm As New frmSavetoDV(mail.To, mail.Subject)
+                Select Case frm.ShowDialog()
+                    Case DialogResult.Yes
+                        SaveItemsToMelranex(New ArrayList From {mail})
+                    Case DialogResult.Ignore
+                        For Each r As String In recipients.Where(Function(x) Not IsIgnored(x))
+                            DVImport.MainModule.objDB.storeProcedureNonQuery("ADDEDITIGNORELIST", New ArrayList From {"USERID", "EMAILID", "EMAILNAME", "VISIBILITY", "KEYID", "MODE"},
+                                New ArrayList From {DVImport.MainModule.strUserId, r, r, 1, -1, 0})
+                        Next
+                        dtIgnoreList = Nothing
+                End Select
+            End Using
+        Catch ex As Exception
+            WriteLog(ex.ToString)
+            If show_error Then MsgBox(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>An address on the user's or the shared ignore list (an address, or a domain entered as "@domain").</summary>
+    Private Function IsIgnored(ByVal address As String) As Boolean
         If dtIgnoreList Is Nothing OrElse dtIgnoreList.Rows.Count = 0 Then
             dtIgnoreList = DVImport.MainModule.objDB.cmdDataTable("SELECT KEYID, USERID,EMAILNAME, EMAILID, VISIBILITY  FROM OUTLOOK_IGNORELIST WHERE (USERID='" & Replace(DVImport.MainModule.strUserId, "'", "''") & "') OR VISIBILITY=0 ORDER BY EMAILNAME")
         End If
-        Dim sender As String = If(mail.SenderEmailAddress, "").ToLower
+        address = address.ToLower
         For Each r As DataRow In dtIgnoreList.Rows
             Dim entry As String = CStr(r("EMAILID")).ToLower
-            If sender = entry OrElse sender.EndsWith("@" & entry) Then Return True
+            If address = entry OrElse address.EndsWith("@" & entry) Then Return True
         Next
         Return False
     End Function
