@@ -167,4 +167,21 @@ Public Class OutlookAddInTests
             MainModule.objUserDefaults.SetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.AttachmentsTypes, "")
         End Try
     End Sub
+    ' Without the client signed in, the save asks for it (Retry starts it, Cancel) and files nothing.
+    <Fact>
+    Public Sub NoSaveWithoutTheClient()
+        Mail("ann@example.com", "Minutes")
+        Dim texts As List(Of String)
+        Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", True).SetValue("LIn", "False")
+        Try
+            Using bx As New Boxes(DialogResult.Cancel)
+                explorer.Click("cmdSaveMailTab")
+                texts = bx.Texts
+            End Using
+        Finally
+            Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", True).SetValue("LIn", "True")
+        End Try
+        Assert.Equal({String.Format(Boxes.Res("msg1") & " " & Boxes.Res("msg4"), GalbeRio.ModMain.strDVTitleLongClient)}, texts)
+        Assert.Null(Document("Minutes.msg"))
+    End Sub
 End Class
