@@ -234,10 +234,10 @@ namespace SqlServerStandIn
                 case "CAST": case "TRY_CAST":
                     {
                         int asAt = Enumerable.Range(open + 1, close - open - 1).Last(i => t[i].Is("AS"));
-                        return "tsql_convert(" + Lit(TypeText(t, asAt + 1, close)) + "," + Range(t, open + 1, asAt) + (name == "TRY_CAST" ? ",NULL,1" : "") + ")";
+                        return Bit(TypeText(t, asAt + 1, close), "tsql_convert(" + Lit(TypeText(t, asAt + 1, close)) + "," + Range(t, open + 1, asAt) + (name == "TRY_CAST" ? ",NULL,1" : "") + ")");
                     }
                 case "CONVERT": case "TRY_CONVERT":
-                    return "tsql_convert(" + Lit(TypeText(t, args[0].s, args[0].e)) + "," + A(1) + (args.Count > 2 ? "," + A(2) : ",NULL") + (name == "TRY_CONVERT" ? ",1" : "") + ")";
+                    return Bit(TypeText(t, args[0].s, args[0].e), "tsql_convert(" + Lit(TypeText(t, args[0].s, args[0].e)) + "," + A(1) + (args.Count > 2 ? "," + A(2) : ",NULL") + (name == "TRY_CONVERT" ? ",1" : "") + ")");
                 case "CEILING": return "tsql_ceiling(" + A(0) + ")";
                 case "COUNT_BIG": return "count(" + All() + ")";
                 case "NCHAR": return "char(" + A(0) + ")";
@@ -261,9 +261,12 @@ namespace SqlServerStandIn
                 case "CONTAINS": case "FREETEXT": return "tsql_contains(" + A(0) + "," + A(1) + "," + (name == "FREETEXT" ? "1" : "0") + ")";
                 case "ISNUMERIC": case "ISDATE": case "CHARINDEX": case "RIGHT": case "REPLICATE": case "STUFF": case "REVERSE": case "CONCAT": case "FLOOR": case "POWER": case "SQRT": case "STR": case "SPACE": case "PATINDEX": case "FORMAT": case "SIGN": case "SQUARE": case "LOG": case "EXP": case "RAND": case "QUOTENAME":
                     return "tsql_" + name.ToLowerInvariant() + "(" + All() + ")";
-                default: return name.StartsWith("#") ? Q(parts.Last().S) + "(" + All() + ")" : parts.Last().S + "(" + All() + ")";
+                default: return name.StartsWith("#") ? Q(parts.Last().S) + "(" + All() + ")" : Bit(rt?.RetType, parts.Last().S + "(" + All() + ")");
             }
         }
+
+        // A bit value read through the bit-typed column of __tsql_bit, so that its result column is typed bit as on SQL Server
+        static string Bit(string type, string sql) => type == "bit" ? "(SELECT __bit FROM __tsql_bit WHERE __bit = " + sql + ")" : sql;
 
         public static string TypeText(List<Tok> t, int s, int e) => string.Concat(t.Skip(s).Take(e - s).Select(x => x.S)).ToLowerInvariant();
     }

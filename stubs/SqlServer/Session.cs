@@ -132,6 +132,7 @@ namespace SqlServerStandIn
             Exec("PRAGMA journal_mode=WAL");
             Exec("CREATE TABLE IF NOT EXISTS __tsql_objects(name TEXT PRIMARY KEY COLLATE NOCASE, type TEXT, def TEXT)");
             foreach (var v in Views) Exec("CREATE TEMP VIEW IF NOT EXISTS " + v);
+            Exec("CREATE TEMP TABLE IF NOT EXISTS __tsql_bit(__bit BIT PRIMARY KEY); INSERT OR IGNORE INTO __tsql_bit VALUES (0), (1)");
             cat = Catalog.For(Db, Conn);
         }
 

@@ -34,7 +34,8 @@ namespace DBOperation.Tests
                     "CREATE TABLE [dbo].[ITEMS]([ID] [int] IDENTITY(1,1) NOT NULL, [NAME] [nvarchar](50) NOT NULL, CONSTRAINT [PK_ITEMS] PRIMARY KEY CLUSTERED ([ID] ASC))",
                     "INSERT INTO ITEMS (NAME) VALUES (N'first') INSERT INTO ITEMS (NAME) VALUES (N'second')",
                     "CREATE PROCEDURE [dbo].[ITEMS_GET] @NAME nvarchar(50) AS\nBEGIN\n SET NOCOUNT ON\n SELECT ID, NAME FROM ITEMS WHERE NAME = @NAME\n SELECT COUNT(*) AS TOTAL FROM ITEMS\nEND",
-                    "CREATE PROCEDURE [dbo].[ITEMS_ADD] @NAME nvarchar(50), @ID int OUTPUT AS\nBEGIN\n INSERT INTO ITEMS (NAME) VALUES (@NAME)\n SET @ID = SCOPE_IDENTITY()\nEND" })
+                    "CREATE PROCEDURE [dbo].[ITEMS_ADD] @NAME nvarchar(50), @ID int OUTPUT AS\nBEGIN\n INSERT INTO ITEMS (NAME) VALUES (@NAME)\n SET @ID = SCOPE_IDENTITY()\nEND",
+                    "CREATE FUNCTION [dbo].[ISFIRST](@ID int) RETURNS BIT AS\nBEGIN\n RETURN CASE WHEN @ID = 1 THEN 1 ELSE 0 END\nEND" })
                     new SqlCommand(sql, c).ExecuteNonQuery();
             }
         }

@@ -41,6 +41,16 @@ namespace DBOperation.Tests
         }
 
         [Fact]
+        public void ComputedBitColumnsReadAsBoolean()
+        {
+            using (var db = Db())
+            {
+                var r = db.cmdDataTable("SELECT CAST(ID - 1 AS BIT) AS C, CONVERT(BIT, 1) AS V, dbo.ISFIRST(ID) AS F FROM ITEMS WHERE ID = 1").Rows[0];
+                Assert.False((bool)r["C"]); Assert.True((bool)r["V"]); Assert.True((bool)r["F"]);
+            }
+        }
+
+        [Fact]
         public void ProcedureDatasetHoldsBothResultSets()
         {
             using (var db = Db())
