@@ -1673,3 +1673,6 @@ CREATE TABLE SCAN_SETTING (
     FILE_NAME_COUNTER INT NULL DEFAULT 1
 )
 GO
+-- ==== 023 EvlaVia: the tab a search was made from (the web client's search pages write WEBMAIN) ====
+ALTER TABLE SAVESEARCH ADD SEARCHTAB NVARCHAR(50) NULL
+GO

@@ -44,7 +44,7 @@ namespace EvlaVia
 
                 if (Common.FileFolderRight(strFileId, RIGHT.OVERWRITEANDDELETE, null) || Common.FileFolderRight(strFileId, RIGHT.CREATEVERSION, null))
                 {
-                    e.UploadedFile.SaveAs(Server.MapPath(System.Web.HttpContext.Current.Request.ApplicationPath + "\\Upload\\" + strTempName));
+                    e.UploadedFile.SaveAs(Server.MapPath("~/Upload/" + strTempName));
 
 
                     String fileName = Path.GetFileNameWithoutExtension(Request["FName"].Trim().ToString()) + Path.GetExtension(strName);
@@ -81,7 +81,7 @@ namespace EvlaVia
                     byte[] filearray = null;
 
 
-                    filearray = Common.GetBytesFromFile(System.Web.HttpContext.Current.Server.MapPath(System.Web.HttpContext.Current.Request.ApplicationPath + "\\Upload\\" + strTempName));
+                    filearray = Common.GetBytesFromFile(System.Web.HttpContext.Current.Server.MapPath("~/Upload/" + strTempName));
                     strParamValue.Add(filearray);
                     SQLDataType.Add(SqlDbType.VarBinary);
                     long liLength = 0;
@@ -103,7 +103,7 @@ namespace EvlaVia
 
                     if (Common.CanOpenbyGDPictureViewer(Path.GetExtension(strTempName)))
                     {
-                        byte[] FirstPageStream = Common.CreateThumbnailNew(System.Web.HttpContext.Current.Server.MapPath(System.Web.HttpContext.Current.Request.ApplicationPath + "\\Upload\\" + strTempName), 170, 220, ref pageCountOUTPUT, 1);
+                        byte[] FirstPageStream = Common.CreateThumbnailNew(System.Web.HttpContext.Current.Server.MapPath("~/Upload/" + strTempName), 170, 220, ref pageCountOUTPUT, 1);
 
                         if (FirstPageStream != null)
                         {

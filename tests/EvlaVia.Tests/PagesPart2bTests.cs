@@ -1,0 +1,73 @@
+using System.Collections.Generic;
+using System.Net;
+using System.Net.Http;
+using System.Text;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>The search and document pages over HTTP (issue 23): the free search (Search.aspx) listed in the
+    /// explorer's grid; a document checked out and back through Main's page methods, checked in as a new version
+    /// (ImportNewVersion.aspx) and downloaded, the new content and the kept version (DownloadFile.aspx).</summary>
+    [Collection("site")]
+    public class PagesPart2bTests
+    {
+        readonly SiteFixture site;
+        readonly HttpClient http;
+        public PagesPart2bTests(SiteFixture site)
+        {
+            this.site = site;
+            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer() }) { Timeout = System.TimeSpan.FromMinutes(5) };
+            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
+            string page = http.GetStringAsync(site.Url + "Default.aspx").Result;
+            Post("Default.aspx", page, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
+        }
+
+        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
+
+        string Post(string page, string html, Dictionary<string, string> values)
+        {
+            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
+            return http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result;
+        }
+
+        string PageMethod(string method, string json) =>
+            http.PostAsync(site.Url + "Main.aspx/" + method, new StringContent(json, Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Result;
+
+        [Fact]
+        public void AFreeSearchByNameListsTheFileInTheExplorerGrid()
+        {
+            string form = http.GetStringAsync(site.Url + "Search.aspx").Result;
+            string answer = Post("Search.aspx", form, new Dictionary<string, string> { { "txtFreeSearch", "offer" }, { "chkNameDesc", "chkNameDesc" }, { "btnFreeSearch", "" } });
+            Assert.Contains("UpdatemainSearch('FREESEARCH')", answer);
+            string main = http.GetStringAsync(site.Url + "Main.aspx").Result;
+            string grid = Post("Main.aspx", main, new Dictionary<string, string> { { "__EVENTTARGET", "" }, { "__EVENTARGUMENT", "LoadSearch" } });
+            Assert.Matches("<td[^>]*>offer.txt</td>", grid);
+        }
+
+        [Fact]
+        public void ADocumentIsCheckedOutAndInAsANewVersionAndDownloaded()
+        {
+            var upload = new MultipartFormDataContent();
+            upload.Add(new ByteArrayContent(Encoding.UTF8.GetBytes("first draft")), "file", "draft.txt");
+            string id = http.PostAsync(site.Url + "UploadFile.aspx?FolderID=FD00000001", upload).Result.Content.ReadAsStringAsync().Result.Trim();
+            string args = "{\"FileID\":\"" + id + "\",\"FileName\":\"draft.txt\"}";
+            Assert.Contains("SUCCESS", PageMethod("CheckOutFile", args));
+            Assert.Contains("SUCCESS", PageMethod("UndoCheckOutFile", args));
+            Assert.Contains("SUCCESS", PageMethod("ImportNewVersion", args));
+
+            string url = "ImportNewVersion.aspx?FID=" + id + "&FName=draft.txt";
+            string form = http.GetStringAsync(site.Url + url).Result;
+            var post = new MultipartFormDataContent();
+            post.Add(new StringContent(Field(form, "__VIEWSTATE")), "__VIEWSTATE");
+            post.Add(new StringContent("second"), "TxtCheckInVersionNotes");
+            post.Add(new StringContent(""), "btnOK");
+            post.Add(new ByteArrayContent(Encoding.UTF8.GetBytes("second draft")), "UCheckInFile", "draft.txt");
+            http.PostAsync(site.Url + url, post).Result.EnsureSuccessStatusCode();
+
+            Assert.Equal("second draft", http.GetStringAsync(site.Url + "DownloadFile.aspx?FLID=" + id + "&EVENT=3").Result);
+            Assert.Equal("first draft", http.GetStringAsync(site.Url + "DownloadFile.aspx?FLID=" + id + "00001&EVENT=3").Result);
+        }
+    }
+}
