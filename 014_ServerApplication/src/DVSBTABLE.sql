@@ -1676,3 +1676,9 @@ GO
 -- ==== 023 EvlaVia: the tab a search was made from (the web client's search pages write WEBMAIN) ====
 ALTER TABLE SAVESEARCH ADD SEARCHTAB NVARCHAR(50) NULL
 GO
+-- ==== 023 EvlaVia: documents' content kept at check-out (ClsCheckInOut reads and clears it at check-in and undo) ====
+CREATE TABLE CHECKOUTFILELIST (
+    FILEID VARCHAR(10) NOT NULL,
+    DOCUMENT VARBINARY(MAX) NULL
+)
+GO

@@ -52,6 +52,9 @@ namespace EvlaVia.Tests
             var upload = new MultipartFormDataContent();
             upload.Add(new ByteArrayContent(Encoding.UTF8.GetBytes("first draft")), "file", "draft.txt");
             string id = http.PostAsync(site.Url + "UploadFile.aspx?FolderID=FD00000001", upload).Result.Content.ReadAsStringAsync().Result.Trim();
+            // the explorer's grid lists the folder first (check-out marks the document in the listed rows)
+            string main = http.GetStringAsync(site.Url + "Main.aspx").Result;
+            Assert.Contains("draft.txt", Post("Main.aspx", main, new Dictionary<string, string> { { "__EVENTTARGET", "" }, { "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##" }, { "TreeMain", "FD00000001|0" } }));
             string args = "{\"FileID\":\"" + id + "\",\"FileName\":\"draft.txt\"}";
             Assert.Contains("SUCCESS", PageMethod("CheckOutFile", args));
             Assert.Contains("SUCCESS", PageMethod("UndoCheckOutFile", args));
