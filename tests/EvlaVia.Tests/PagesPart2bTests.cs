@@ -7,8 +7,8 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>The search and document pages over HTTP (issue 23): the free search (Search.aspx) listed in the
-    /// explorer's grid; a document checked out and back through Main's page methods, checked in as a new version
+    /// <summary>The search and document pages over HTTP (issue 23): the free and the advanced search (Search.aspx,
+    /// AdvancedSearch.aspx) listed in the explorer's grid; a document checked out and back through Main's page methods, checked in as a new version
     /// (ImportNewVersion.aspx) and downloaded, the new content and the kept version (DownloadFile.aspx).</summary>
     [Collection("site")]
     public class PagesPart2bTests
@@ -36,7 +36,7 @@ namespace EvlaVia.Tests
             http.PostAsync(site.Url + "Main.aspx/" + method, new StringContent(json, Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Result;
 
         [Fact]
-        public void AFreeSearchByNameListsTheFileInTheExplorerGrid()
+        public void SearchesByNameListTheFileInTheExplorerGrid()
         {
             string form = http.GetStringAsync(site.Url + "Search.aspx").Result;
             string answer = Post("Search.aspx", form, new Dictionary<string, string> { { "txtFreeSearch", "offer" }, { "chkNameDesc", "chkNameDesc" }, { "btnFreeSearch", "" } });
@@ -44,6 +44,14 @@ namespace EvlaVia.Tests
             string main = http.GetStringAsync(site.Url + "Main.aspx").Result;
             string grid = Post("Main.aspx", main, new Dictionary<string, string> { { "__EVENTTARGET", "" }, { "__EVENTARGUMENT", "LoadSearch" } });
             Assert.Matches("<td[^>]*>offer.txt</td>", grid);
+
+            // the advanced search by name: all words, latest versions, files and folders, the whole vault
+            form = http.GetStringAsync(site.Url + "AdvancedSearch.aspx").Result;
+            answer = Post("AdvancedSearch.aspx", form, new Dictionary<string, string> { { "HDNFFID", WebUtility.HtmlDecode(Regex.Match(form, "id=\"HDNFFID\" name=\"HDNFFID\" value=\"([^\"]*)\"").Groups[1].Value) }, { "rdgAdvSearch", "0" },
+                { "rdgVersions", "0" }, { "cmbfilefolder", "0" }, { "txtAdvSearch", "offer" }, { "chkFlName", "chkFlName" }, { "btnSearch", "" } });
+            Assert.Contains("window.UpdateMain()", answer);
+            main = http.GetStringAsync(site.Url + "Main.aspx").Result;
+            Assert.Matches("<td[^>]*>offer.txt</td>", Post("Main.aspx", main, new Dictionary<string, string> { { "__EVENTTARGET", "" }, { "__EVENTARGUMENT", "LoadSearch" } }));
         }
 
         [Fact]
