@@ -9,7 +9,8 @@ namespace EvlaVia.Tests
 {
     /// <summary>The search and document pages over HTTP (issue 23): the free and the advanced search (Search.aspx,
     /// AdvancedSearch.aspx) listed in the explorer's grid; a document checked out and back through Main's page methods, checked in as a new version
-    /// (ImportNewVersion.aspx) and downloaded, the new content and the kept version (DownloadFile.aspx).</summary>
+    /// (ImportNewVersion.aspx) and downloaded, the new content and the kept version (DownloadFile.aspx) listed in
+    /// VersionViewer.aspx.</summary>
     [Collection("site")]
     public class PagesPart2bTests
     {
@@ -79,6 +80,7 @@ namespace EvlaVia.Tests
 
             Assert.Equal("second draft", http.GetStringAsync(site.Url + "DownloadFile.aspx?FLID=" + id + "&EVENT=3").Result);
             Assert.Equal("first draft", http.GetStringAsync(site.Url + "DownloadFile.aspx?FLID=" + id + "00001&EVENT=3").Result);
+            Assert.Matches("<td[^>]*>draft.txt</td>", http.GetStringAsync(site.Url + "VersionViewer.aspx?FID=" + id).Result);
         }
     }
 }
