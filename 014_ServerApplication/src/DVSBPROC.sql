@@ -2945,3 +2945,13 @@ BEGIN
     WHERE FILEID = @SRCFILEID
 END
 GO
+-- 023 EvlaVia's RequestCheckIn: who holds the document FILEID checked out, as "<user name>\<user id>" (the page shows
+-- the name and sends the task to the id).
+CREATE PROCEDURE CHECKED_OUT_BY @FILEID VARCHAR(10)
+AS
+BEGIN
+    SET NOCOUNT ON;
+    SELECT U.USERNAME + '\' + U.USERID AS CHECKEDOUTBY FROM CONTAINER C INNER JOIN USERMASTER U ON U.USERID = C.CHECKOUTBY
+    WHERE C.FILEID = @FILEID
+END
+GO

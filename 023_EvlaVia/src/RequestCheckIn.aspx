@@ -17,7 +17,7 @@
     <dx:ASPxDateEdit ID="dtDueDate" runat="server" />
     <dx:ASPxLabel ID="lblPriority" runat="server" Text="Priority" />
     <dx:ASPxRadioButtonList ID="rdPriority" runat="server"><Items>
-      <dx:ListEditItem Text="Low" Value="0" /><dx:ListEditItem Text="Normal" Value="1" /><dx:ListEditItem Text="High" Value="2" />
+      <dx:ListEditItem Text="High" Value="H" /><dx:ListEditItem Text="Normal" Value="N" />
     </Items></dx:ASPxRadioButtonList>
     <dx:ASPxButton ID="btnSend" runat="server" Text="Send" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ __doPostBack('', 'Add'); }" /></dx:ASPxButton>
     <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" />
