@@ -8,7 +8,7 @@ using Xunit;
 namespace EvlaVia.Tests
 {
     /// <summary>The search and document pages over HTTP (issue 23): the free and the advanced search (Search.aspx,
-    /// AdvancedSearch.aspx) listed in the explorer's grid; a document checked out and back through Main's page methods, checked in as a new version
+    /// AdvancedSearch.aspx) and Main's search box listed in the explorer's grid; a document checked out and back through Main's page methods, checked in as a new version
     /// (ImportNewVersion.aspx) and downloaded, the new content and the kept version (DownloadFile.aspx) listed in
     /// VersionViewer.aspx.</summary>
     [Collection("site")]
@@ -39,10 +39,15 @@ namespace EvlaVia.Tests
         [Fact]
         public void SearchesByNameListTheFileInTheExplorerGrid()
         {
+            // Main's search box, with the user's search options (first: the session holds no earlier results)
+            string main = http.GetStringAsync(site.Url + "Main.aspx").Result;
+            Assert.Matches("<td[^>]*>offer.txt</td>", Post("Main.aspx", main, new Dictionary<string, string> { { "__EVENTTARGET", "" },
+                { "__EVENTARGUMENT", "LoadSearchbtnSearchMain_new1" }, { "btnSearchMain_new1", "offer" } }));
+
             string form = http.GetStringAsync(site.Url + "Search.aspx").Result;
             string answer = Post("Search.aspx", form, new Dictionary<string, string> { { "txtFreeSearch", "offer" }, { "chkNameDesc", "chkNameDesc" }, { "btnFreeSearch", "" } });
             Assert.Contains("UpdatemainSearch('FREESEARCH')", answer);
-            string main = http.GetStringAsync(site.Url + "Main.aspx").Result;
+            main = http.GetStringAsync(site.Url + "Main.aspx").Result;
             string grid = Post("Main.aspx", main, new Dictionary<string, string> { { "__EVENTTARGET", "" }, { "__EVENTARGUMENT", "LoadSearch" } });
             Assert.Matches("<td[^>]*>offer.txt</td>", grid);
 
