@@ -449,3 +449,70 @@ Partial Public Class frmAddProfile
         EnableDisableBtn()
     End Sub
 End Class
+
+Partial Public Class frmAddProfile
+    ''' <summary>New external rule from the drop-down menu: independent (a lookup) or dependent (a query).</summary>
+    Private Sub barIndependent_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles barIndependent.ItemClick, barDependent.ItemClick
+        OpenExtRule(e.Item Is barIndependent, "")
+    End Sub
+
+    ''' <summary>Edits the rule of the focused index, named by its EXTERNALID.</summary>
+    Private Sub btnEditIndex_Click(sender As Object, e As EventArgs) Handles btnEditIndex.Click, lkpEditRule.Click
+        Dim id As String = CStr(gvAssgProp.GetFocusedRowCellValue("EXTERNALID") & "")
+        If id = "" Then Exit Sub
+        Dim r() As DataRow = dt_exttable.Select("ID='" & id.Replace("'", "''") & "'")
+        If r.Length > 0 Then OpenExtRule(r(0)("INDEXRELATION").ToString <> "True", id)
+    End Sub
+
+    ''' <summary>frmDynamicIndex edits dt_exttable in place; its results make or update the rule row, and the
+    ''' assigned indexes show which rule fills them.</summary>
+    Private Sub OpenExtRule(ByVal independent As Boolean, ByVal id As String)
+        Try
+            gvAssgProp.PostEditor()
+            If dtProp.Rows.Count = 0 Then Exit Sub
+            If dt_exttable.Columns.Count = 0 Then
+                For Each c As String In {"ID", "PROFILEID", "PROPERTYIDS", "DEPENDENTON", "QUERY", "LOOKUP", "INDEXTYPE", "DSNNAME", "COLUMN_LIST", "INDEXRELATION"}
+                    dt_exttable.Columns.Add(c)
+                Next
+            End If
+            Using f As New frmDynamicIndex(dtProp, independent, dt_exttable, If(id = "", 1, 2), id)
+                f.indexType = independent
+                If f.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+                Dim row As DataRow
+                If id = "" Then
+                    cntExtRuleId += 1
+                    row = dt_exttable.NewRow
+                    row("ID") = CStr(cntExtRuleId)
+                    row("PROFILEID") = strProfID
+                    dt_exttable.Rows.Add(row)
+                Else
+                    row = dt_exttable.Select("ID='" & id.Replace("'", "''") & "'")(0)
+                End If
+                row("PROPERTYIDS") = f.dvIndexID
+                row("DEPENDENTON") = f.dependentOn
+                row("QUERY") = f.extQuery
+                row("LOOKUP") = f.lookUpField
+                row("INDEXTYPE") = "1"
+                row("DSNNAME") = f.dsnName
+                row("COLUMN_LIST") = f.columnList
+                row("INDEXRELATION") = If(independent, "False", "True")
+            End Using
+            For Each p As DataRow In dtProp.Rows
+                p("EXTERNALID") = "" : p("EDITFIELD") = ImageService.Images(0)
+                For Each r As DataRow In dt_exttable.Rows
+                    If r("PROPERTYIDS").ToString.Contains(p("PROPERTYID").ToString) Then
+                        p("EXTERNALID") = r("ID").ToString
+                        If r("INDEXRELATION").ToString = "True" Then p("DEPENDSON") = r("DEPENDENTON").ToString Else p("EDITFIELD") = ImageService.Images(1)
+                        Exit For
+                    End If
+                Next
+            Next
+            gvAssgProp.RefreshData()
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If show_error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+    End Sub
+End Class

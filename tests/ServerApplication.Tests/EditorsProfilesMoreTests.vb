@@ -1,0 +1,107 @@
+Imports DevExpress.XtraEditors
+Imports DevExpress.XtraGrid.Views.Grid
+Imports Server_Application
+
+' The profile dialog's further jobs as the Profiles tab opens it: external index rules.
+<Collection("db")>
+Public Class EditorsProfilesMoreTests
+    Private Shared ReadOnly MainModule As Type = GetType(frmServer).Assembly.GetType("Server_Application.MainModule")
+
+    Private ReadOnly fx As SqlServerFixture
+
+    Public Sub New(fx As SqlServerFixture)
+        Me.fx = fx
+        System.Data.SqlClient.SqlConnection.ClearAllPools()
+        M("connectionString") = SqlServerFixture.ConnectionString
+        M("objDB") = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
+        M("strUserId") = "UR0001"
+        M("dbUserName") = New System.Data.SqlClient.SqlConnectionStringBuilder(SqlServerFixture.ConnectionString).UserID
+        fx.SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\DVSB\Server", "SQLInstanceName", "127.0.0.1," & SqlServerFixture.Port)
+        fx.SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\DVSB\Server", "DocsLocation", Path.GetTempPath())
+        fx.SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\DVSB\Server", "LNCULTURE", "en-US")
+    End Sub
+
+    Private Shared Property M(ByVal name As String) As Object
+        Get
+            Return MainModule.GetField(name).GetValue(Nothing)
+        End Get
+        Set(value As Object)
+            MainModule.GetField(name).SetValue(Nothing, Convert.ChangeType(value, MainModule.GetField(name).FieldType))
+        End Set
+    End Property
+
+    Private Shared Function View(ByVal f As Form, ByVal grid As String) As GridView
+        Return CType(Boxes.Find(Of DevExpress.XtraGrid.GridControl)(f, grid).MainView, GridView)
+    End Function
+
+    Private Shared Function Rows(ByVal gv As GridView, ByVal col As String) As List(Of String)
+        Return Enumerable.Range(0, gv.RowCount).Select(Function(i) CStr(gv.GetRowCellValue(i, col))).ToList
+    End Function
+
+    Private Shared Sub Click(ByVal f As Form, ByVal button As String)
+        Boxes.Find(Of SimpleButton)(f, button).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    ' An independent rule made from the New rule menu is saved with the profile for the index it fills.
+    <Fact>
+    Public Sub AnIndependentRuleIsSavedWithTheProfile()
+        Dim index As String = "i" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim profile As String = "p" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim f As New frmServer
+        f.Show()
+        Dim tree As DevExpress.XtraTreeList.TreeList = Boxes.Find(Of DevExpress.XtraTreeList.TreeList)(f, "trvleft")
+        Dim caption As String = New Resources.ResourceManager("Server_Application.Resources", GetType(frmServer).Assembly).GetString("frmServer_trvLeft_Node7")
+        tree.SetFocusedNode(tree.GetNodeList().First(Function(n) CStr(n.GetValue(0)) = caption))
+        Dim tabs As DevExpress.XtraTab.XtraTabControl = Boxes.Find(Of DevExpress.XtraTab.XtraTabControl)(f, "tcProfileProperty")
+        Using b As New Boxes(DialogResult.Yes)
+            tabs.SelectedTabPage = Boxes.Find(Of DevExpress.XtraTab.XtraTabPage)(f, "XtraTabPage3")
+            b.On(Of frmAddProperties)(Sub(d)
+                                          Boxes.Find(Of TextEdit)(d, "txtProperty").Text = index
+                                          Click(d, "cmdSave")
+                                          If d.Visible Then d.Close()
+                                      End Sub)
+            Click(f, "cmdAddProp")
+            Dim pid As String = CStr(SqlServerFixture.Scalar("SELECT PROPERTYID FROM PROPERTIES WHERE PROPERTYNAME=@p0", index))
+            tabs.SelectedTabPage = Boxes.Find(Of DevExpress.XtraTab.XtraTabPage)(f, "XtraTabPage1")
+            b.On(Of frmAddProfile)(Sub(d)
+                                       Boxes.Find(Of TextEdit)(d, "txtProfile").Text = profile
+                                       Dim avail As GridView = View(d, "gdAvailProp")
+                                       avail.ClearSelection()
+                                       avail.SelectRow(Rows(avail, "PROPERTYID").IndexOf(pid))
+                                       Click(d, "cmdAdd")
+                                       Click(d, "cmdSave")
+                                       If d.Visible Then d.Close()
+                                   End Sub)
+            Click(f, "cmdAddProf")
+            Dim prof As String = CStr(SqlServerFixture.Scalar("SELECT PROFILEID FROM PROFILE WHERE PROFILENAME=@p0", profile))
+            Dim gvProf As GridView = View(f, "gdProfile")
+            gvProf.FocusedRowHandle = Rows(gvProf, "PROFILENAME").IndexOf(profile)
+            Dim opened As Boolean = False, ext As String = Nothing
+            b.On(Of frmDynamicIndex)(Sub(d)
+                                         opened = True
+                                         Boxes.Find(Of LookUpEdit)(d, "lkpIndependentDVIndexes").EditValue = pid
+                                         Dim cols As ComboBoxEdit = Boxes.Find(Of ComboBoxEdit)(d, "cmbIndependentIndexes")
+                                         cols.Properties.Items.Add("CODE")
+                                         cols.SelectedIndex = 0
+                                         Boxes.Find(Of TextEdit)(d, "txtLookupField").Text = "NAME"
+                                         Boxes.Find(Of MemoEdit)(d, "txttestQuery").Tag = "SELECT CODE, NAME FROM T"
+                                         Click(d, "btnSave")
+                                         If d.Visible Then d.Close()
+                                     End Sub)
+            b.On(Of frmAddProfile)(Sub(d)
+                                       CType(d.GetType().GetProperty("barIndependent", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(d), DevExpress.XtraBars.BarButtonItem).PerformClick()
+                                       ext = View(d, "gdAssgProp").GetRowCellValue(0, "EXTERNALID") & ""
+                                       Click(d, "cmdSave")
+                                       If d.Visible Then d.Close()
+                                   End Sub)
+            Click(f, "cmdEditProf")
+            Assert.True(opened)
+            Assert.NotEqual("", ext)
+            Assert.False(CBool(SqlServerFixture.Scalar("SELECT INDEXRELATION FROM EXT_PROFILE_DETAIL WHERE PROFILEID=@p0", prof)))
+            Assert.Equal(pid, SqlServerFixture.Scalar("SELECT PROPERTYIDS FROM EXT_PROFILE_DETAIL WHERE PROFILEID=@p0", prof))
+            Assert.Equal("CODE,NAME", SqlServerFixture.Scalar("SELECT COLUMN_LIST FROM EXT_PROFILE_DETAIL WHERE PROFILEID=@p0", prof))
+        End Using
+        f.Dispose()
+    End Sub
+End Class
