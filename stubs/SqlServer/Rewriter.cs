@@ -23,6 +23,31 @@ namespace SqlServerStandIn
         static int Close(List<Tok> t, int i) { int d = 0; for (int j = i; j < t.Count; j++) { if (t[j].IsOp("(")) d++; else if (t[j].IsOp(")") && --d == 0) return j; } throw Parser.Syntax(null); }
         static int CaseEnd(List<Tok> t, int i) { int d = 0; for (int j = i; j < t.Count; j++) { if (t[j].Is("CASE")) d++; else if (t[j].Is("END") && --d == 0) return j; } throw Parser.Syntax(null); }
 
+        // T-SQL's "name = expression" in a select list names a column: it becomes "expression AS name".
+        static List<Tok> AliasFirst(List<Tok> t, int s, int e)
+        {
+            bool list = false; int d = 0;
+            for (int j = s; j < e; j++)
+            {
+                if (t[j].IsOp("(")) d++; else if (t[j].IsOp(")")) d--;
+                if (d != 0) continue;
+                if (t[j].Is("SELECT")) { list = true; continue; }
+                if (t[j].Is("FROM") || t[j].Is("INTO") || t[j].Is("WHERE") || t[j].Is("SET") || t[j].Is("UNION") || t[j].Is("ORDER")) list = false;
+                if (!list || j + 2 >= e || !t[j + 1].IsOp("=") || !(t[j].K == K.Q || t[j].K == K.W && !Sep.Contains(t[j].U))) continue;
+                if (!(t[j - 1].Is("SELECT") || t[j - 1].Is("DISTINCT") || t[j - 1].IsOp(","))) continue;
+                int k = j + 2, dd = 0;
+                for (; k < e; k++)
+                {
+                    if (t[k].IsOp("(")) dd++; else if (t[k].IsOp(")")) dd--;
+                    if (dd == 0 && (t[k].IsOp(",") || t[k].Is("FROM") || t[k].Is("INTO"))) break;
+                }
+                var r = t.GetRange(s, j - s);
+                r.AddRange(t.GetRange(j + 2, k - j - 2)); r.Add(new Tok(K.W, "AS")); r.Add(t[j]); r.AddRange(t.GetRange(k, e - k));
+                return r;
+            }
+            return null;
+        }
+
         public static List<(int s, int e)> Args(List<Tok> t, int s, int e)
         {
             var r = new List<(int, int)>(); int d = 0, st = s;
@@ -40,6 +65,7 @@ namespace SqlServerStandIn
 
         public string Range(List<Tok> t, int s, int e)
         {
+            var r = AliasFirst(t, s, e); if (r != null) return Range(r, 0, r.Count);
             var items = new List<Item>();
             for (int i = s; i < e;)
             {

@@ -2,7 +2,7 @@ Imports DevExpress.XtraEditors
 Imports DevExpress.XtraGrid.Views.Grid
 Imports Server_Application
 
-' The profile dialog's further jobs as the Profiles tab opens it: external index rules.
+' The profile dialog's further jobs as the Profiles tab opens it: external index rules made and opened again.
 <Collection("db")>
 Public Class EditorsProfilesMoreTests
     Private Shared ReadOnly MainModule As Type = GetType(frmServer).Assembly.GetType("Server_Application.MainModule")
@@ -101,6 +101,25 @@ Public Class EditorsProfilesMoreTests
             Assert.False(CBool(SqlServerFixture.Scalar("SELECT INDEXRELATION FROM EXT_PROFILE_DETAIL WHERE PROFILEID=@p0", prof)))
             Assert.Equal(pid, SqlServerFixture.Scalar("SELECT PROPERTYIDS FROM EXT_PROFILE_DETAIL WHERE PROFILEID=@p0", prof))
             Assert.Equal("CODE,NAME", SqlServerFixture.Scalar("SELECT COLUMN_LIST FROM EXT_PROFILE_DETAIL WHERE PROFILEID=@p0", prof))
+
+            ' Opened again, the index shows its rule, and Edit index opens that rule; Cancel keeps it.
+            Dim rule As String = Nothing
+            b.On(Of frmDynamicIndex)(Sub(d)
+                                         rule = d.ruleID
+                                         Click(d, "btnCancel")
+                                         If d.Visible Then d.Close()
+                                     End Sub)
+            b.On(Of frmAddProfile)(Sub(d)
+                                       ext = View(d, "gdAssgProp").GetRowCellValue(0, "EXTERNALID") & ""
+                                       View(d, "gdAssgProp").FocusedRowHandle = 0
+                                       Click(d, "btnEditIndex")
+                                       Click(d, "cmdSave")
+                                       If d.Visible Then d.Close()
+                                   End Sub)
+            Click(f, "cmdEditProf")
+            Dim saved As String = CStr(SqlServerFixture.Scalar("SELECT CAST(ID AS NVARCHAR(10)) FROM EXT_PROFILE_DETAIL WHERE PROFILEID=@p0", prof))
+            Assert.Equal(saved, ext)
+            Assert.Equal(saved, rule)
         End Using
         f.Dispose()
     End Sub
