@@ -1673,3 +1673,6 @@ CREATE TABLE SCAN_SETTING (
     FILE_NAME_COUNTER INT NULL DEFAULT 1
 )
 GO
+-- Masks made by the administrator (frmAddMask, numeric masks of frmAddProperties) are CUSTOM; the given ones are not.
+ALTER TABLE MASK ADD CUSTOM BIT NOT NULL DEFAULT 0
+GO

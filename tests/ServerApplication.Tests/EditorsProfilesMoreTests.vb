@@ -123,4 +123,36 @@ Public Class EditorsProfilesMoreTests
         End Using
         f.Dispose()
     End Sub
+    ' A mask added from the index dialog's mask list is stored as the administrator's own (CUSTOM) regular expression.
+    <Fact>
+    Public Sub AMaskAddedFromTheIndexDialogIsStored()
+        Dim mask As String = "m" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim f As New frmServer
+        f.Show()
+        Dim tree As DevExpress.XtraTreeList.TreeList = Boxes.Find(Of DevExpress.XtraTreeList.TreeList)(f, "trvleft")
+        Dim caption As String = New Resources.ResourceManager("Server_Application.Resources", GetType(frmServer).Assembly).GetString("frmServer_trvLeft_Node7")
+        tree.SetFocusedNode(tree.GetNodeList().First(Function(n) CStr(n.GetValue(0)) = caption))
+        Boxes.Find(Of DevExpress.XtraTab.XtraTabControl)(f, "tcProfileProperty").SelectedTabPage = Boxes.Find(Of DevExpress.XtraTab.XtraTabPage)(f, "XtraTabPage3")
+        Using b As New Boxes(DialogResult.Yes)
+            b.On(Of frmAddMask)(Sub(d)
+                                    Boxes.Find(Of TextEdit)(d, "txtMaskName").Text = mask
+                                    Boxes.Find(Of TextEdit)(d, "txtEditMask").Text = "[0-9]{3}"
+                                    Boxes.Find(Of TextEdit)(d, "txtSample").Text = "123"
+                                    Click(d, "btnOK")
+                                    If d.Visible Then d.Close()
+                                End Sub)
+            b.On(Of frmMaskProp)(Sub(d)
+                                     Boxes.Find(Of ComboBoxEdit)(d, "cmbMask").SelectedIndex = 3
+                                     Click(d, "btnadd")
+                                     If d.Visible Then d.Close()
+                                 End Sub)
+            b.On(Of frmAddProperties)(Sub(d)
+                                          Click(d, "btnMask")
+                                          If d.Visible Then d.Close()
+                                      End Sub)
+            Click(f, "cmdAddProp")
+        End Using
+        Assert.Equal("RegEx|[0-9]{3}|123|1", SqlServerFixture.Scalar("SELECT MASKTYPE + '|' + EDITMASK + '|' + SAMPLE + '|' + CAST(CUSTOM AS VARCHAR(1)) FROM MASK WHERE MASKNAME=@p0", mask))
+        f.Dispose()
+    End Sub
 End Class
