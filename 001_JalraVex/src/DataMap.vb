@@ -34,6 +34,7 @@ Friend Module DataMap
 
     Friend Function DbValue(ByVal value As Object) As Object
         If value Is Nothing Then Return DBNull.Value
+        If TypeOf value Is Date AndAlso CDate(value) = Date.MinValue Then Return DBNull.Value   ' a date not set yet
         If TypeOf value Is [Enum] Then Return Convert.ToInt32(value)
         Return value
     End Function

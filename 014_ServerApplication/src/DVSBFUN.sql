@@ -572,3 +572,12 @@ BEGIN
     RETURN (SELECT USERNAME FROM USERMASTER WHERE USERID = @UID)
 END
 GO
+-- 023 EvlaVia (WFInitiate, the REST API's transitions): a step's due date, its days (WFSTEPS.DUEBY) after ('+') or
+-- before ('-') a date. The step's time of day (DUETIME) is taken as given: the date keeps its own time.
+CREATE FUNCTION DBO.ADDDUEDAYS (@FROMDATE DATETIME, @DAYS INT, @DUETIME NVARCHAR(MAX), @SIGN CHAR(1))
+RETURNS DATETIME
+AS
+BEGIN
+    RETURN DATEADD(DAY, CASE WHEN @SIGN = '-' THEN -ISNULL(@DAYS, 0) ELSE ISNULL(@DAYS, 0) END, @FROMDATE)
+END
+GO

@@ -111,6 +111,7 @@ namespace DevExpress.Web
         {
             Items.Clear(); containers.Clear(); Controls.Clear();
             IEnumerable src = DataSource is DataTable dt ? dt.DefaultView : DataSource as IEnumerable;
+            ViewState["DataTable"] = DataSource as DataTable;   // a table's items come back after a post-back
             if (src != null) foreach (object o in src) Items.Add(new DataViewItem { DataItem = o, VisibleIndex = Items.Count });
             foreach (var item in Items)
             {
@@ -120,6 +121,11 @@ namespace DevExpress.Web
                 Controls.Add(c);
                 c.DataBind();
             }
+        }
+        protected override void LoadViewState(object savedState)
+        {
+            base.LoadViewState(savedState);
+            if (ViewState["DataTable"] is DataTable t) { DataSource = t; DataBind(); }
         }
         public Control FindItemControl(string id, DataViewItem item)
         {

@@ -1,0 +1,60 @@
+using System.Collections.Generic;
+using System.Net;
+using System.Net.Http;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>The site's workflow pages over HTTP: starting a workflow on a document.</summary>
+    [Collection("site")]
+    public class PagesPart3bTests
+    {
+        readonly SiteFixture site;
+        readonly HttpClient http;
+        public PagesPart3bTests(SiteFixture site)
+        {
+            this.site = site;
+            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer(), AllowAutoRedirect = false }) { Timeout = System.TimeSpan.FromMinutes(5) };
+            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
+        }
+
+        object Sql(string sql)
+        {
+            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
+            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
+            {
+                c.Open();
+                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
+            }
+        }
+
+        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
+
+        string Post(string page, string html, Dictionary<string, string> values)
+        {
+            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
+            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
+            return WebUtility.HtmlDecode(http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result);
+        }
+
+        [Fact]
+        public void AUserStartsAWorkflowOnADocument()
+        {
+            string page0 = http.GetStringAsync(site.Url + "Default.aspx").Result;
+            Post("Default.aspx", page0, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
+            http.GetStringAsync(site.Url + "Main.aspx").Wait();   // the explorer opens the workflow library's connection; it starts workflows
+            Sql("UPDATE USERMASTER SET FULLNAME = 'Site Administrator' WHERE USERID = 'UR0001'");
+            Sql("INSERT INTO WFMASTER (WFID, WFNAME, WFDESC, CREATEDBY, MANAGERS, WATCHERS) VALUES ('WF00000902', 'Review', 'One-step review', 'UR0001', 'UR0001', '')");
+            Sql("INSERT INTO WFSTEPS (STEPID, WFID, ORDERNO, STEPNAME, STEPINSTRUCTIONS, PARTICIPANTS, DUEBY) VALUES ('ST00000902', 'WF00000902', 1, 'Read it', 'Read the offer', 'UR0001', 2)");
+            const string page = "WFInitiate.aspx?WFID=WF00000902&DOCID=FL00000001";
+            string form = http.GetStringAsync(site.Url + page).Result;
+            Assert.Contains(">Read it<", form);      // the first step
+            Assert.Contains(">offer.txt<", form);    // the document
+            string started = Post(page, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "COMMIT" }, { "txtComments", "Please read" } });
+            Assert.Contains("parent.update_cabinet();", started);
+            Assert.Equal("ST00000902", Sql("SELECT CURRENTSTEP FROM WFINSTANCEMASTER WHERE WFID = 'WF00000902' AND DOCIDS = 'FL00000001'"));
+            Assert.Equal("UR0001", Sql("SELECT D.NEXTPARTICIPANT FROM WFINSTANCEDETAILS D INNER JOIN WFINSTANCEMASTER I ON I.INSTANCEID = D.INSTANCEID WHERE I.WFID = 'WF00000902'"));
+        }
+    }
+}
