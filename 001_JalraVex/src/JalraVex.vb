@@ -325,6 +325,8 @@ Public Enum TransOccursWhen
     <ComponentModel.Browsable(False)> Any = AnyParticipant
     <ComponentModel.Browsable(False)> All = AllParticipants
     <ComponentModel.Browsable(False)> AnyNumber = XParticipants
+    ' The web client's (WFProcess) transition on which a participant takes the step over (his take-ownership box).
+    <ComponentModel.Browsable(False)> AllocateTime
 End Enum
 
 #End Region

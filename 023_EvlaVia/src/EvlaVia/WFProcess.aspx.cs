@@ -371,7 +371,7 @@ namespace EvlaVia
                     WFinstanceDetails objPrevInstanceDetails = objWFInstance.InstanceDetails.Find(m => m.ProcessID == objCurInstanceDetails.PrevProcessID);
                     switch (objCurInstanceDetails.AssignType)
                     {
-                        case WFAssignType.Users:
+                        case WFAssignType.Byuser:
                             foreach (WFUserActions objWFUserActions in objPrevInstanceDetails.UserActions)
                             {
                                 drStatus = dtStatus.NewRow();
@@ -385,7 +385,7 @@ namespace EvlaVia
                                 dtStatus.Rows.Add(drStatus);
                             }
                             break;
-                        case WFAssignType.Direct:
+                        case WFAssignType.Auto_NoAction:
 
                             WFSteps objPreviousSteps = new WFSteps(objPrevInstanceDetails.StepID);
                             drStatus = dtStatus.NewRow();
@@ -399,7 +399,7 @@ namespace EvlaVia
                             dtStatus.Rows.Add(drStatus);
                             objPreviousSteps.Dispose();
                             break;
-                        case WFAssignType.Indirect:
+                        case WFAssignType.Auto_IndexMatch:
                             WFSteps objNewStep = new WFSteps(objPrevInstanceDetails.StepID);
                             drStatus = dtStatus.NewRow();
                             drStatus["ATTACHDOCSID"] = DBNull.Value;
@@ -1220,7 +1220,7 @@ namespace EvlaVia
                         }
                     }
 
-                    if (((WFInstance)ViewState["WFINSTANCE"]).TriggerType == WFTriggerType.Users)
+                    if (((WFInstance)ViewState["WFINSTANCE"]).TriggerType == WFTriggerType.Manual)
                     {
                         NextStepParti.IsTriggeredByUser = true;
                     }
@@ -1257,7 +1257,7 @@ namespace EvlaVia
                     {
                         if (NextStepParti.ItemCount == 0)
                         {
-                            Common.ShowMessage(Resources.Resource.App_MessageTitle, JalraVex.Resources.messages.W24);
+                            Common.ShowMessage(Resources.Resource.App_MessageTitle, Resources.messages.W24);
                             return;
                         }
                     }
@@ -1286,7 +1286,7 @@ namespace EvlaVia
                             {
                                 string strPath = HttpContext.Current.Server.MapPath("Upload") + "\\" + str;
 
-                                var pdfdoc = new PDFSign();                             
+                                var pdfdoc = new PDFSignDll.PDFSign();                             
                                 pdfdoc.LoadPDFDocument(File.ReadAllBytes(strPath));
                                 pdfdoc.DigitalSignatureCertificate = pdfdoc.LoadCertificate((byte[])dtCert.Rows[0]["PFXFILE"], Common.strEndUsrCertpwd);
                                 pdfdoc.VisibleSignature = (from m in (List<WFStepTransitions>)ViewState["WFTRANS"] where m.TRANSID == TrnasID select m).ToList()[0].SIGNATUREVISIBILITY;
@@ -1296,7 +1296,7 @@ namespace EvlaVia
                                 pdfdoc.SignerContactInformation = dt.Rows[0]["CONTACTINFO"].ToString();
                                 pdfdoc.SignatureImage = (byte[])dt.Rows[0]["IMAGEFILE"];
                                 pdfdoc.SignedBy = dtCert.Rows[0]["COMMONNAME"].ToString();
-                                pdfdoc.SignatureImagePosition = SignatureImageType.Image_Scale_Text;
+                                pdfdoc.SignatureImagePosition = PDFSignDll.SignatureImageType.Image_Scale_Text;
                                 pdfdoc.AppendSignature = true;
 
 
@@ -1372,7 +1372,7 @@ namespace EvlaVia
                                  objChkIn.CheckIn(strID, str, dtSize.Rows[0]["FILESIZE"].ToString(),
                                     Convert.ToInt16(dtSize.Rows[0]["PAGECOUNT"]),
                                     Resources.Resource.AppVerDigiSignature, false, true, false,
-                                    clsAppSetting.ApplicationSetting.UserID);
+                                    clsAppSetting.ApplicationSetting.UserID, "", "0", 0, "", false, false, "", false, str, ClsCheckInOut.VersionSaveAs.KeepOriginal);
                                 
                                 Common.AddSignatureLog(strID, -1, "", Convert.ToString(dtCert.Rows[0]["CRID"]));
                                 dtSize.Dispose();
@@ -1456,14 +1456,14 @@ namespace EvlaVia
                                 }
                             }
                         }
-                        blnDone = objUserAction.SaveUserAction(WFAssignType.Users, Convert.ToInt16(hdnWFProcess["objWFInstance.InstanceID"]), WFCompletion_Cancel_Type.Not_Completed, hdnWFProcess["objWFInstance.CurrentStep"].ToString(), PartiAttachment.GetItemList, NextStepParti.GetItemList);
+                        blnDone = objUserAction.SaveUserAction(WFAssignType.Byuser, Convert.ToInt16(hdnWFProcess["objWFInstance.InstanceID"]), WFCompletion_Cancel_Type.None, hdnWFProcess["objWFInstance.CurrentStep"].ToString(), PartiAttachment.GetItemList, NextStepParti.GetItemList);
                         ResetInstance(Convert.ToInt32(hdnWFProcess["objWFInstance.InstanceID"]));
                     }
                 }
                 else
                 {
                     blnDone = true;
-                    Common.ShowMessage(Resources.Resource.App_MessageTitle, JalraVex.Resources.messages.W17);
+                    Common.ShowMessage(Resources.Resource.App_MessageTitle, Resources.messages.W17);
                     ResetInstance(Convert.ToInt32(hdnWFProcess["objWFInstance.InstanceID"]));
                 }
                 objUserAction.Dispose();
@@ -1767,7 +1767,7 @@ namespace EvlaVia
 
                     if (WfLocked && !clsAppSetting.ApplicationSetting.IsAdmin)
                     {
-                        Common.ShowMessage(Resources.Resource.App_MessageTitle, JalraVex.Resources.messages.W25);
+                        Common.ShowMessage(Resources.Resource.App_MessageTitle, Resources.messages.W25);
                         string InstLockBy;                       
                             InstLockBy = (objDB.cmdExecuteScalar("SELECT USERNAME FROM USERMASTER WHERE USERID=(SELECT INSTANCELOCKBY FROM WFINSTANCEMASTER WHERE INSTANCEID=" + Convert.ToInt16(hdnWFProcess["objWFInstance.InstanceID"]) + ")")).ToString();
                         if (InstLockBy == "-1")
