@@ -6,7 +6,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>The site's workflow pages over HTTP: starting a workflow on a document.</summary>
+    /// <summary>The site's workflow pages over HTTP: starting a workflow on a document and acting on its step.</summary>
     [Collection("site")]
     public class PagesPart3bTests
     {
@@ -39,14 +39,14 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
-        public void AUserStartsAWorkflowOnADocument()
+        public void AUserStartsAWorkflowOnADocumentAndActsOnItsStep()
         {
             string page0 = http.GetStringAsync(site.Url + "Default.aspx").Result;
             Post("Default.aspx", page0, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
             http.GetStringAsync(site.Url + "Main.aspx").Wait();   // the explorer opens the workflow library's connection; it starts workflows
             Sql("UPDATE USERMASTER SET FULLNAME = 'Site Administrator' WHERE USERID = 'UR0001'");
             Sql("INSERT INTO WFMASTER (WFID, WFNAME, WFDESC, CREATEDBY, MANAGERS, WATCHERS) VALUES ('WF00000902', 'Review', 'One-step review', 'UR0001', 'UR0001', '')");
-            Sql("INSERT INTO WFSTEPS (STEPID, WFID, ORDERNO, STEPNAME, STEPINSTRUCTIONS, PARTICIPANTS, DUEBY) VALUES ('ST00000902', 'WF00000902', 1, 'Read it', 'Read the offer', 'UR0001', 2)");
+            Sql("INSERT INTO WFSTEPS (STEPID, WFID, ORDERNO, STEPNAME, STEPINSTRUCTIONS, PARTICIPANTS, DUEBY, REFDOCIDS) VALUES ('ST00000902', 'WF00000902', 1, 'Read it', 'Read the offer', 'UR0001', 2, '')");
             const string page = "WFInitiate.aspx?WFID=WF00000902&DOCID=FL00000001";
             string form = http.GetStringAsync(site.Url + page).Result;
             Assert.Contains(">Read it<", form);      // the first step
@@ -55,6 +55,16 @@ namespace EvlaVia.Tests
             Assert.Contains("parent.update_cabinet();", started);
             Assert.Equal("ST00000902", Sql("SELECT CURRENTSTEP FROM WFINSTANCEMASTER WHERE WFID = 'WF00000902' AND DOCIDS = 'FL00000001'"));
             Assert.Equal("UR0001", Sql("SELECT D.NEXTPARTICIPANT FROM WFINSTANCEDETAILS D INNER JOIN WFINSTANCEMASTER I ON I.INSTANCEID = D.INSTANCEID WHERE I.WFID = 'WF00000902'"));
+            // the participant takes the step's one transition, which completes the workflow
+            Sql("INSERT INTO WFSTEPTRANSITIONS (TRANSID, STEPID, ORDERNO, ACTIONNAME, COMPLETESWF) VALUES ('TR00000902', 'ST00000902', 1, 'Approve', 1)");
+            string instance = Sql("SELECT INSTANCEID FROM WFINSTANCEMASTER WHERE WFID = 'WF00000902'").ToString();
+            string process = "WFProcess.aspx?WFID=" + instance + "&TREETAG=WFLOWATM";
+            string step = http.GetAsync(site.Url + process).Result.Content.ReadAsStringAsync().Result;
+            System.IO.File.WriteAllText("/tmp/h24b-step.html", step);
+            Assert.Contains(">offer.txt<", step);
+            string acted = Post(process, step, new Dictionary<string, string> { { "__EVENTARGUMENT", "COMMIT##TR00000902##" }, { "txtComment", "Approved" } });
+            System.IO.File.WriteAllText("/tmp/h24b-acted.html", acted);
+            Assert.Equal("TR00000902", Sql("SELECT A.TRANSID FROM WFUSERACTIONS A INNER JOIN WFINSTANCEDETAILS D ON D.PROCESSID = A.PROCESSID WHERE D.INSTANCEID = " + instance + " AND A.COMMENTS = 'Approved'"));
         }
     }
 }

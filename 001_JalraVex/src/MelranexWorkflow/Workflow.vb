@@ -221,7 +221,7 @@ Namespace MelranexWorkflow
         End Sub
     End Class
 
-    Public Class WFSteps
+    <Serializable> Public Class WFSteps
         Implements IWFSteps, IDisposable
 
         Public Property STEPID As String Implements IWFSteps.STEPID
@@ -324,7 +324,7 @@ Namespace MelranexWorkflow
         End Sub
     End Class
 
-    Public Class WFStepTransitions
+    <Serializable> Public Class WFStepTransitions
         Implements IWFStepTransitions, IDisposable
 
         Public Property TRANSID As String Implements IWFStepTransitions.TRANSID
@@ -430,7 +430,7 @@ Namespace MelranexWorkflow
         End Sub
     End Class
 
-    Public Class WFInstance
+    <Serializable> Public Class WFInstance
         Implements IWFinstanceMaster, IDisposable
 
         Public Property InstanceID As Integer Implements IWFinstanceMaster.InstanceID
@@ -527,7 +527,7 @@ Namespace MelranexWorkflow
         End Sub
     End Class
 
-    Public Class WFinstanceDetails
+    <Serializable> Public Class WFinstanceDetails
         Implements IWFinstanceDetails, IDisposable
 
         Public Property ProcessID As Integer Implements IWFinstanceDetails.ProcessID
@@ -577,7 +577,7 @@ Namespace MelranexWorkflow
         End Sub
     End Class
 
-    Public Class WFUserActions
+    <Serializable> Public Class WFUserActions
         Implements IWFuserActions, IDisposable
 
         Public Property UserActionID As Integer Implements IWFuserActions.UserActionID

@@ -1,0 +1,70 @@
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="EvlaVia.WFProcess" %>
+<%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
+<%@ Register Src="Controls/UCAttachment.ascx" TagPrefix="uc" TagName="Attachment" %>
+<%-- A participant acts on a workflow's step (WFProcess.aspx?WFID=<instance>&TREETAG=<WFLOWATM|WFLOWPBM|WFLOWMW>):
+     its documents, participants, instructions and notes; the post-back "COMMIT##<transition>##<SIGN or not>"
+     takes the transition (commit). --%>
+<!DOCTYPE html>
+<html xmlns="http://www.w3.org/1999/xhtml">
+<head runat="server"><title>Workflow step</title><link rel="stylesheet" href="css/site.css" /></head>
+<body>
+<form id="form1" runat="server">
+  <asp:ScriptManager ID="ScriptManager1" runat="server" />
+  <dx:ASPxGlobalEvents ID="ASPxGlobalEvents1" runat="server" />
+  <asp:HiddenField ID="hdnWFInstanceID" runat="server" />
+  <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional"><ContentTemplate>
+    <asp:HiddenField ID="TxtFilesAttached" runat="server" />
+  </ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxLabel ID="lblDoc" runat="server" Text="Documents" />
+  <asp:UpdatePanel ID="UpdDocs" runat="server" UpdateMode="Conditional"><ContentTemplate><uc:Attachment ID="DocsAttachement" runat="server" /></ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxLabel ID="lblParti" runat="server" Text="Participants" />
+  <asp:UpdatePanel ID="UpdParti" runat="server" UpdateMode="Conditional"><ContentTemplate><uc:Attachment ID="PartiAttachment" runat="server" /></ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxLabel ID="lblInstruction" runat="server" Text="Instructions" />
+  <dx:ASPxLabel ID="lblDue" runat="server" Text="Due" />
+  <dx:ASPxLabel ID="dtDueDate" runat="server" />
+  <dx:ASPxMemo ID="txtInst" runat="server" />
+  <dx:ASPxLabel ID="lblComment" runat="server" Text="Notes" />
+  <dx:ASPxGridView ID="gvNotes" runat="server" />
+  <dx:ASPxLabel ID="lblRefDocs" runat="server" Text="Reference documents" />
+  <asp:UpdatePanel ID="UpdRef" runat="server" UpdateMode="Conditional"><ContentTemplate><uc:Attachment ID="RefDocsAttachement" runat="server" /></ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxCheckBox ID="chkDelegate" runat="server" Text="Delegate to" />
+  <dx:ASPxComboBox ID="drpUser" runat="server" />
+  <asp:UpdatePanel ID="upNextAction" runat="server" UpdateMode="Conditional"><ContentTemplate>
+    <dx:ASPxRoundPanel ID="pnlUserAction" runat="server" HeaderText="Action">
+
+        <dx:ASPxRadioButtonList ID="rdTransition" runat="server" />
+        <dx:ASPxCheckBox ID="chkTransition" runat="server" />
+        <dx:ASPxLabel ID="lblTrans" runat="server" Text="Next step" />
+        <dx:ASPxComboBox ID="cmbTransition" runat="server" />
+        <dx:ASPxLabel ID="lblparticipant" runat="server" Text="Participants" />
+        <asp:UpdatePanel ID="UpdNextParti" runat="server" UpdateMode="Conditional"><ContentTemplate><uc:Attachment ID="NextStepParti" runat="server" /></ContentTemplate></asp:UpdatePanel>
+        <dx:ASPxLabel ID="lblCompletesWF" runat="server" />
+
+    </dx:ASPxRoundPanel>
+  </ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxLabel ID="lblComments" runat="server" Text="Comments" />
+  <dx:ASPxMemo ID="txtComment" runat="server" />
+  <dx:ASPxLabel ID="ASPxLabel1" runat="server" Text="Attach documents" />
+  <asp:UpdatePanel ID="UpdNextDocs" runat="server" UpdateMode="Conditional"><ContentTemplate><uc:Attachment ID="NextDocsAttachement" runat="server" /></ContentTemplate></asp:UpdatePanel>
+  <asp:HiddenField ID="HdnFileIDs" runat="server" />
+  <asp:HiddenField ID="HdnAddedFileNames" runat="server" />
+  <asp:HiddenField ID="HdnRemovedFileNames" runat="server" />
+  <dx:ASPxUploadControl ID="ASPxUploadControl1" runat="server" OnFileUploadComplete="UploadControl_FileUploadComplete" />
+  <asp:HiddenField ID="hdnPasswordRequired" runat="server" />
+  <asp:HiddenField ID="hdnDigitallySign" runat="server" />
+  <asp:HiddenField ID="hdnblnFoundPDF" runat="server" />
+  <dx:ASPxCheckBox ID="chkTakeOwnership" runat="server" Text="Take ownership" />
+  <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" />
+  <dx:ASPxButton ID="btnOk" runat="server" Text="OK" AutoPostBack="false" />
+  <dx:ASPxHiddenField ID="hdnWFProcess" runat="server" />
+  <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
+  <dx:ASPxCallbackPanel ID="cbPnlMenu" runat="server" OnCallback="cbPnlMenu_Callback"><dx:ASPxPopupMenu ID="MnuGrid" runat="server" /></dx:ASPxCallbackPanel>
+  <dx:ASPxPopupControl ID="ProcessTooltip" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl1" runat="server"><dx:ASPxLabel ID="lblProcessTooltip" runat="server" /></dx:PopupControlContentControl></dx:ASPxPopupControl>
+  <dx:ASPxPopupControl ID="ASPxPopupControl1" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl2" runat="server">
+    <dx:ASPxLabel ID="lblUploadedFiles" runat="server" /><dx:ASPxLabel ID="lblUploadedFileLength" runat="server" />
+    <dx:ASPxProgressBar ID="ASPxProgressBar2" runat="server" />
+    <dx:ASPxLabel ID="lblEstimatedTime" runat="server" /><dx:ASPxLabel ID="lblSpeed" runat="server" />
+  </dx:PopupControlContentControl></dx:ASPxPopupControl>
+</form>
+</body>
+</html>
