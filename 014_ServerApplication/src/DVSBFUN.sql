@@ -581,3 +581,28 @@ BEGIN
     RETURN DATEADD(DAY, CASE WHEN @SIGN = '-' THEN -ISNULL(@DAYS, 0) ELSE ISNULL(@DAYS, 0) END, @FROMDATE)
 END
 GO
+-- 023 EvlaVia (WFProcess): the names of the users whose ids stand one after another, @LEN characters each, in @IDS
+-- (WFINSTANCEMASTER.INSTANCEVIEWBY: who has the instance open), comma-separated; '' for none.
+CREATE FUNCTION DBO.GETUSERSFROMID (@IDS NVARCHAR(MAX), @LEN INT)
+RETURNS NVARCHAR(MAX)
+AS
+BEGIN
+    DECLARE @RESULT NVARCHAR(MAX), @REST NVARCHAR(MAX), @NAME NVARCHAR(255)
+    SET @RESULT = ''
+    SET @REST = ISNULL(@IDS, '')
+    WHILE LEN(@REST) >= @LEN AND @LEN > 0
+    BEGIN
+        SET @NAME = NULL
+        SELECT @NAME = USERNAME FROM USERMASTER WHERE USERID = SUBSTRING(@REST, 1, @LEN)
+        IF @NAME IS NOT NULL
+        BEGIN
+            IF @RESULT = ''
+                SET @RESULT = @NAME
+            ELSE
+                SET @RESULT = @RESULT + ',' + @NAME
+        END
+        SET @REST = SUBSTRING(@REST, @LEN + 1, LEN(@REST))
+    END
+    RETURN @RESULT
+END
+GO

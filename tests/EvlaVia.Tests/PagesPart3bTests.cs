@@ -33,6 +33,9 @@ namespace EvlaVia.Tests
 
         string Post(string page, string html, Dictionary<string, string> values)
         {
+            // the page's hidden fields go back as the browser sends them
+            foreach (Match m in Regex.Matches(html, "<input type=\"hidden\" id=\"[^\"]*\" name=\"([^\"]*)\" value=\"([^\"]*)\""))
+                if (!values.ContainsKey(m.Groups[1].Value)) values[m.Groups[1].Value] = WebUtility.HtmlDecode(m.Groups[2].Value);
             values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
             if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
             return WebUtility.HtmlDecode(http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result);
@@ -56,15 +59,14 @@ namespace EvlaVia.Tests
             Assert.Equal("ST00000902", Sql("SELECT CURRENTSTEP FROM WFINSTANCEMASTER WHERE WFID = 'WF00000902' AND DOCIDS = 'FL00000001'"));
             Assert.Equal("UR0001", Sql("SELECT D.NEXTPARTICIPANT FROM WFINSTANCEDETAILS D INNER JOIN WFINSTANCEMASTER I ON I.INSTANCEID = D.INSTANCEID WHERE I.WFID = 'WF00000902'"));
             // the participant takes the step's one transition, which completes the workflow
-            Sql("INSERT INTO WFSTEPTRANSITIONS (TRANSID, STEPID, ORDERNO, ACTIONNAME, COMPLETESWF) VALUES ('TR00000902', 'ST00000902', 1, 'Approve', 1)");
+            Sql("INSERT INTO WFSTEPTRANSITIONS (TRANSID, STEPID, ORDERNO, ACTIONNAME, COMPLETESWF, MOVESTOSTEP) VALUES ('TR00000902', 'ST00000902', 1, 'Approve', 1, '')");
             string instance = Sql("SELECT INSTANCEID FROM WFINSTANCEMASTER WHERE WFID = 'WF00000902'").ToString();
             string process = "WFProcess.aspx?WFID=" + instance + "&TREETAG=WFLOWATM";
-            string step = http.GetAsync(site.Url + process).Result.Content.ReadAsStringAsync().Result;
-            System.IO.File.WriteAllText("/tmp/h24b-step.html", step);
+            string step = http.GetStringAsync(site.Url + process).Result;
             Assert.Contains(">offer.txt<", step);
             string acted = Post(process, step, new Dictionary<string, string> { { "__EVENTARGUMENT", "COMMIT##TR00000902##" }, { "txtComment", "Approved" } });
-            System.IO.File.WriteAllText("/tmp/h24b-acted.html", acted);
             Assert.Equal("TR00000902", Sql("SELECT A.TRANSID FROM WFUSERACTIONS A INNER JOIN WFINSTANCEDETAILS D ON D.PROCESSID = A.PROCESSID WHERE D.INSTANCEID = " + instance + " AND A.COMMENTS = 'Approved'"));
+            Assert.Equal(true, Sql("SELECT COMPLETED FROM WFINSTANCEMASTER WHERE INSTANCEID = " + instance));   // the transition completes the workflow
         }
     }
 }
