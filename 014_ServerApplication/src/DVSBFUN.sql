@@ -572,3 +572,37 @@ BEGIN
     RETURN (SELECT USERNAME FROM USERMASTER WHERE USERID = @UID)
 END
 GO
+-- 023 EvlaVia (WFInitiate, the REST API's transitions): a step's due date, its days (WFSTEPS.DUEBY) after ('+') or
+-- before ('-') a date. The step's time of day (DUETIME) is taken as given: the date keeps its own time.
+CREATE FUNCTION DBO.ADDDUEDAYS (@FROMDATE DATETIME, @DAYS INT, @DUETIME NVARCHAR(MAX), @SIGN CHAR(1))
+RETURNS DATETIME
+AS
+BEGIN
+    RETURN DATEADD(DAY, CASE WHEN @SIGN = '-' THEN -ISNULL(@DAYS, 0) ELSE ISNULL(@DAYS, 0) END, @FROMDATE)
+END
+GO
+-- 023 EvlaVia (WFProcess): the names of the users whose ids stand one after another, @LEN characters each, in @IDS
+-- (WFINSTANCEMASTER.INSTANCEVIEWBY: who has the instance open), comma-separated; '' for none.
+CREATE FUNCTION DBO.GETUSERSFROMID (@IDS NVARCHAR(MAX), @LEN INT)
+RETURNS NVARCHAR(MAX)
+AS
+BEGIN
+    DECLARE @RESULT NVARCHAR(MAX), @REST NVARCHAR(MAX), @NAME NVARCHAR(255)
+    SET @RESULT = ''
+    SET @REST = ISNULL(@IDS, '')
+    WHILE LEN(@REST) >= @LEN AND @LEN > 0
+    BEGIN
+        SET @NAME = NULL
+        SELECT @NAME = USERNAME FROM USERMASTER WHERE USERID = SUBSTRING(@REST, 1, @LEN)
+        IF @NAME IS NOT NULL
+        BEGIN
+            IF @RESULT = ''
+                SET @RESULT = @NAME
+            ELSE
+                SET @RESULT = @RESULT + ',' + @NAME
+        END
+        SET @REST = SUBSTRING(@REST, @LEN + 1, LEN(@REST))
+    END
+    RETURN @RESULT
+END
+GO

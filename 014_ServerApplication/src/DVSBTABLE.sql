@@ -1695,3 +1695,17 @@ GO
 -- Masks made by the administrator (frmAddMask, numeric masks of frmAddProperties) are CUSTOM; the given ones are not.
 ALTER TABLE MASK ADD CUSTOM BIT NOT NULL DEFAULT 0
 GO
+-- The workflow a file or folder is in (WFINSTANCEMASTER.INSTANCEID; -1: none): WFInitiate refuses to start a
+-- second one on it, the explorer (Main) reads it.
+ALTER TABLE CONTAINER ADD WFINSTANCEID INT NOT NULL DEFAULT -1
+GO
+ALTER TABLE FOLDERSTRUCTURE ADD WFINSTANCEID INT NOT NULL DEFAULT -1
+GO
+-- A workflow instance that a participant has open (the web client's WFProcess and explorer, the REST API): locked,
+-- by whom, who views it.
+ALTER TABLE WFINSTANCEMASTER ADD INSTANCELOCK BIT NOT NULL DEFAULT 0
+GO
+ALTER TABLE WFINSTANCEMASTER ADD INSTANCELOCKBY NVARCHAR(MAX) NULL
+GO
+ALTER TABLE WFINSTANCEMASTER ADD INSTANCEVIEWBY NVARCHAR(MAX) NULL
+GO
