@@ -71,7 +71,7 @@ Partial Public Class frmgdpict_scanner
     ''' with a backslash. For example, "C:\Data\" gives "C:\Data\Melranex\Scanner\". This path ends
     ''' with a backslash, so file names can be appended directly.
     ''' </summary>
-    Property strScanFolderName As String = MainModule.objUserDefaults.GetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.DVPath, Nothing) & "Melranex\Scanner\"
+    Property strScanFolderName As String = MainModule.objUserDefaults.GetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.DVPath, Nothing) & IO.Path.Combine("Melranex", "Scanner") & IO.Path.DirectorySeparatorChar
     ''' <summary>
     ''' Unlike the scanner folder, this path has no trailing backslash, so a separator must be added
     ''' before appending a file name.

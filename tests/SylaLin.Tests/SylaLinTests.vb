@@ -56,7 +56,7 @@ Public Class SylaLinTests
     End Sub
 
     ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page.
-    <Fact(Skip:="the batch scan takes the first page and does not finish: the page file under the scanner folder (Melranex\Scanner\, backslashes) is not read back by Image.FromFile under Mono, and the run then waits")>
+    <Fact(Skip:="the batch scan saves the first page under Melranex/Scanner/ and then waits: the run does not finish")>
     Public Sub AScanOfThreePagesSplitsAtTheBlankPageIntoTwoDocuments()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "sylalin-scan-" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(dir)
