@@ -56,7 +56,7 @@ Public Class SylaLinTests
     End Sub
 
     ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page.
-    <Fact(Skip:="the batch scan saves the first page under Melranex/Scanner/ and then waits: the run does not finish")>
+    <Fact(Skip:="the scan runs to its end (each sheet answered with scan more) but gives 2 documents and only 1 page: the page after the blank page is not kept")>
     Public Sub AScanOfThreePagesSplitsAtTheBlankPageIntoTwoDocuments()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "sylalin-scan-" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(dir)
@@ -72,6 +72,11 @@ Public Class SylaLinTests
         JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
         Dim docs As String() = Nothing, pages As Integer
         Using b As New Boxes
+            ' after each sheet the station asks what next: scan more, until the folder is used up
+            b.On(Of frmdialogscan)(Sub(d)
+                                       d.blnscanmore = True
+                                       d.DialogResult = DialogResult.OK
+                                   End Sub)
             b.On(Of frmgdpict_scanner)(Sub(f)
                                            Dim prof = CType(GetType(frmgdpict_scanner).GetProperty("PropProfSim", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ProfileProperty.ProfileProperty)
                                            CType(GetType(ProfileProperty.ProfileProperty).GetProperty("lkpProfile", Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(prof), DevExpress.XtraEditors.LookUpEdit).EditValue = "PF0001"
