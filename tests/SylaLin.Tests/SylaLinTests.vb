@@ -56,7 +56,7 @@ Public Class SylaLinTests
     End Sub
 
     ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page.
-    <Fact(Skip:="the scan runs to its end (each sheet answered with scan more) but gives 2 documents and only 1 page: the page after the blank page is not kept")>
+    <Fact(Skip:="the scan saves page 1 and asks what next; after scan more, the blank page opens document 2 and BatchScan stops in its Catch: getExtension finds strfileformat empty (the job's FILEFORMAT was not taken up) and EndsWith(Nothing) throws")>
     Public Sub AScanOfThreePagesSplitsAtTheBlankPageIntoTwoDocuments()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "sylalin-scan-" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(dir)
@@ -74,8 +74,7 @@ Public Class SylaLinTests
         Using b As New Boxes
             ' after each sheet the station asks what next: scan more, until the folder is used up
             b.On(Of frmdialogscan)(Sub(d)
-                                       d.blnscanmore = True
-                                       d.DialogResult = DialogResult.OK
+                                       CType(GetType(frmdialogscan).GetProperty("btnScanMore", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d), DevExpress.XtraEditors.SimpleButton).PerformClick()
                                    End Sub)
             b.On(Of frmgdpict_scanner)(Sub(f)
                                            Dim prof = CType(GetType(frmgdpict_scanner).GetProperty("PropProfSim", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ProfileProperty.ProfileProperty)
