@@ -56,7 +56,7 @@ Public Class SylaLinTests
     End Sub
 
     ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page.
-    <Fact(Skip:="the batch scan takes the first page and does not finish: the page file under the scanner folder (Melranex\Scanner\, backslashes) is not read back by Image.FromFile under Mono, and the run then waits")>
+    <Fact(Skip:="the scan saves page 1 and asks what next; after scan more, the blank page opens document 2 and BatchScan stops in its Catch: getExtension finds strfileformat empty (the job's FILEFORMAT was not taken up) and EndsWith(Nothing) throws")>
     Public Sub AScanOfThreePagesSplitsAtTheBlankPageIntoTwoDocuments()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "sylalin-scan-" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(dir)
@@ -72,6 +72,10 @@ Public Class SylaLinTests
         JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
         Dim docs As String() = Nothing, pages As Integer
         Using b As New Boxes
+            ' after each sheet the station asks what next: scan more, until the folder is used up
+            b.On(Of frmdialogscan)(Sub(d)
+                                       CType(GetType(frmdialogscan).GetProperty("btnScanMore", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                                   End Sub)
             b.On(Of frmgdpict_scanner)(Sub(f)
                                            Dim prof = CType(GetType(frmgdpict_scanner).GetProperty("PropProfSim", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ProfileProperty.ProfileProperty)
                                            CType(GetType(ProfileProperty.ProfileProperty).GetProperty("lkpProfile", Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(prof), DevExpress.XtraEditors.LookUpEdit).EditValue = "PF0001"
