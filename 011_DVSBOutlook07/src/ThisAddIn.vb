@@ -161,7 +161,11 @@ Public NotInheritable Class ThisAddIn
     ''' <summary>An address on the user's or the shared ignore list (an address, or a domain entered as "@domain").</summary>
     Private Function IsIgnored(ByVal address As String) As Boolean
         If dtIgnoreList Is Nothing OrElse dtIgnoreList.Rows.Count = 0 Then
-            dtIgnoreList = DVImport.MainModule.objDB.cmdDataTable("SELECT KEYID, USERID,EMAILNAME, EMAILID, VISIBILITY  FROM OUTLOOK_IGNORELIST WHERE (USERID='" & Replace(DVImport.MainModule.strUserId, "'", "''") & "') OR VISIBILITY=0 ORDER BY EMAILNAME")
+            dtIgnoreList = New DataTable
+            Using cmd As New SqlClient.SqlCommand("SELECT KEYID, USERID,EMAILNAME, EMAILID, VISIBILITY  FROM OUTLOOK_IGNORELIST WHERE (USERID=@USERID) OR VISIBILITY=0 ORDER BY EMAILNAME", DVImport.MainModule.objDB.sqlcon), da As New SqlClient.SqlDataAdapter(cmd)
+                cmd.Parameters.AddWithValue("@USERID", DVImport.MainModule.strUserId)
+                da.Fill(dtIgnoreList)
+            End Using
         End If
         address = address.ToLower
         For Each r As DataRow In dtIgnoreList.Rows

@@ -689,4 +689,14 @@ Partial Module MainModule
 #End Region
 
 
+
+    ''' <summary>The rows of sql run on objDB with the values as @P0, @P1 ...</summary>
+    Public Function ParamTable(ByVal sql As String, ParamArray values() As Object) As DataTable
+        Dim dt As New DataTable
+        Using cmd As New SqlClient.SqlCommand(sql, objDB.sqlcon), da As New SqlClient.SqlDataAdapter(cmd)
+            For i As Integer = 0 To values.Length - 1 : cmd.Parameters.AddWithValue("@P" & i, values(i)) : Next
+            da.Fill(dt)
+        End Using
+        Return dt
+    End Function
 End Module

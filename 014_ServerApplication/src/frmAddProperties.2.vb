@@ -53,7 +53,7 @@ Partial Public Class frmAddProperties
             If cmbData.Properties.Items.Count = 1 Then cmbData.Properties.Items.AddRange(New Object() {"Numeric", "Date"})
             If cmbDynamic.Properties.Items.Count = 0 Then cmbDynamic.Properties.Items.AddRange(New Object() {"Text", "Numeric", "Date", "Users/Groups"})
             fillcmbDSNlilst()
-            dsprop = objDB.cmdDataset("SELECT PID,PROPERTYID,PROPERTYVALUE FROM PROPERTYVALUE WHERE PROPERTYID='" & Replace(If(strPropID, ""), "'", "''") & "'")
+            dsprop = New DataSet : dsprop.Tables.Add(ParamTable("SELECT PID,PROPERTYID,PROPERTYVALUE FROM PROPERTYVALUE WHERE PROPERTYID=@P0", If(strPropID, "")))
             lbxValue.DataSource = dsprop.Tables(0)
             lbxValue.DisplayMember = "PROPERTYVALUE"
             lbxValue.ValueMember = "PID"
@@ -64,7 +64,7 @@ Partial Public Class frmAddProperties
                 rdgprop.SelectedIndex = 0
                 Exit Sub
             End If
-            Dim r As DataRow = objDB.cmdDataTable("SELECT PROPERTYNAME,PROPERTYDESC,DATATYPE,PROPERTYFLAG,MASKID,UNIQUEVAL,DYNAMIC_TAGS,LOCKED,INHERITED FROM PROPERTIES WHERE PROPERTYID='" & Replace(strPropID, "'", "''") & "'").Rows(0)
+            Dim r As DataRow = ParamTable("SELECT PROPERTYNAME,PROPERTYDESC,DATATYPE,PROPERTYFLAG,MASKID,UNIQUEVAL,DYNAMIC_TAGS,LOCKED,INHERITED FROM PROPERTIES WHERE PROPERTYID=@P0", strPropID).Rows(0)
             txtProperty.Text = r("PROPERTYNAME").ToString
             txtDesc.Text = r("PROPERTYDESC").ToString
             strDataType = r("DATATYPE").ToString
@@ -72,7 +72,7 @@ Partial Public Class frmAddProperties
             chkInherit.Checked = CBool(r("INHERITED"))
             maskid = r("MASKID").ToString
             OLDMASKID = maskid
-            If maskid <> "" Then txtMask.Text = CStr(objDB.cmdExecuteScalar("SELECT MASKNAME FROM MASK WHERE MASKID='" & Replace(maskid, "'", "''") & "'", False))
+            If maskid <> "" Then txtMask.Text = CStr(ParamTable("SELECT ISNULL(MAX(MASKNAME), '-1') FROM MASK WHERE MASKID=@P0", maskid).Rows(0)(0))
             Select Case r("PROPERTYFLAG").ToString
                 Case "0"
                     rdgprop.SelectedIndex = 1

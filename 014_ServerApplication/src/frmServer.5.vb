@@ -551,7 +551,7 @@ Partial Public Class frmServer
         Try
             If gvProfile.FocusedRowHandle < 0 Then Exit Sub
             Dim id As New ArrayList From {CStr(gvProfile.GetFocusedRowCellValue("PROFILEID"))}
-            If CInt(objDB.cmdExecuteScalar("SELECT COUNT(*) FROM FOLDERSTRUCTURE WHERE PROFID='" & Replace(id(0), "'", "''") & "'", False)) > 0 Then
+            If CInt(ParamTable("SELECT COUNT(*) FROM FOLDERSTRUCTURE WHERE PROFID=@P0", id(0)).Rows(0)(0)) > 0 Then
                 XtraMessageBox.Show(Message("PP3"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
             End If
@@ -579,7 +579,7 @@ Partial Public Class frmServer
         Try
             If gvProperty.FocusedRowHandle < 0 Then Exit Sub
             Dim id As New ArrayList From {CStr(gvProperty.GetFocusedRowCellValue("PROPERTYID"))}
-            If CInt(objDB.cmdExecuteScalar("SELECT COUNT(*) FROM PROFILEPROPERTIES WHERE PROPERTYID='" & Replace(id(0), "'", "''") & "'", False)) > 0 Then
+            If CInt(ParamTable("SELECT COUNT(*) FROM PROFILEPROPERTIES WHERE PROPERTYID=@P0", id(0)).Rows(0)(0)) > 0 Then
                 XtraMessageBox.Show(Message("PP4"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
             End If

@@ -42,7 +42,12 @@ namespace WebManager
         {
             try
             {
-                DataTable dt = Program.objDB.cmdDataTable("SELECT USERID,USERNAME,PASSWARD FROM USERMASTER WHERE USERNAME='" + txtUserName.Text.Trim().Replace("'", "''") + "' AND DELFLAG='1'");
+                DataTable dt = new DataTable();
+                using (var cmd = new System.Data.SqlClient.SqlCommand("SELECT USERID,USERNAME,PASSWARD FROM USERMASTER WHERE USERNAME=@USERNAME AND DELFLAG='1'", Program.objDB.sqlcon))
+                {
+                    cmd.Parameters.AddWithValue("@USERNAME", txtUserName.Text.Trim());
+                    new System.Data.SqlClient.SqlDataAdapter(cmd).Fill(dt);
+                }
                 if (dt.Rows.Count == 0 || dt.Rows[0]["PASSWARD"].ToString() != (GalbeRio.ModMain.EncryptString(txtPassword.Text) ?? ""))
                 {
                     DevExpress.XtraEditors.XtraMessageBox.Show(this, Program.Message("UL1").ToString(), GalbeRio.ModMain.strDVTitleWeb, MessageBoxButtons.OK, MessageBoxIcon.Error);
@@ -50,7 +55,13 @@ namespace WebManager
                 }
                 string userId = dt.Rows[0]["USERID"].ToString();
                 // only administrators manage the site, as login() checks for a remembered user
-                if (Convert.ToString(Program.objDB.cmdExecuteScalar("SELECT USERID FROM USERGROUP WHERE USERID='" + userId + "' AND GROUPID='GR0001'", false)) == "-1")
+                object admin;
+                using (var cmd = new System.Data.SqlClient.SqlCommand("SELECT USERID FROM USERGROUP WHERE USERID=@USERID AND GROUPID='GR0001'", Program.objDB.sqlcon))
+                {
+                    cmd.Parameters.AddWithValue("@USERID", userId);
+                    admin = cmd.ExecuteScalar();
+                }
+                if (admin == null || admin is DBNull)
                 {
                     DevExpress.XtraEditors.XtraMessageBox.Show(this, Program.Message("UL2").ToString(), GalbeRio.ModMain.strDVTitleWeb, MessageBoxButtons.OK, MessageBoxIcon.Error);
                     return;

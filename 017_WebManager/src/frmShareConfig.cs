@@ -40,7 +40,12 @@ namespace WebManager
             btnCancel.Click += (s, e) => { DialogResult = DialogResult.Cancel; };
             try
             {
-                DataTable dt = Program.objDB.cmdDataTable("SELECT SETPWD,PWD,EXPIREDT FROM SHARELINK WHERE TOKENID='" + tokenId.Replace("'", "''") + "'");
+                DataTable dt = new DataTable();
+                using (var cmd = new System.Data.SqlClient.SqlCommand("SELECT SETPWD,PWD,EXPIREDT FROM SHARELINK WHERE TOKENID=@TOKENID", Program.objDB.sqlcon))
+                {
+                    cmd.Parameters.AddWithValue("@TOKENID", tokenId);
+                    new System.Data.SqlClient.SqlDataAdapter(cmd).Fill(dt);
+                }
                 if (dt.Rows.Count > 0)
                 {
                     chkPassword.Checked = dt.Rows[0]["SETPWD"] != DBNull.Value && Convert.ToBoolean(dt.Rows[0]["SETPWD"]);
