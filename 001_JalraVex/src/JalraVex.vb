@@ -300,6 +300,8 @@ Public Enum SignatureLocation
     BottomRight
     BottomMiddle
     BottomLeft
+    ' The web client's transition without a signature (WFNewTransition).
+    <ComponentModel.Browsable(False)> None
 End Enum
 
 Public Enum WorkflowMode
@@ -327,6 +329,9 @@ Public Enum TransOccursWhen
     <ComponentModel.Browsable(False)> AnyNumber = XParticipants
     ' The web client's (WFProcess) transition on which a participant takes the step over (his take-ownership box).
     <ComponentModel.Browsable(False)> AllocateTime
+    ' The web client's designer (Workflow_Designer) names who performs these in its tooltips; nothing sets them yet.
+    <ComponentModel.Browsable(False)> Automatic
+    <ComponentModel.Browsable(False)> AutomaticNotification
 End Enum
 
 #End Region

@@ -505,6 +505,7 @@ namespace DevExpress.Web
             base.AddAttributesToRender(writer);
         }
         protected override void OnPreRender(EventArgs e) { base.OnPreRender(e); if (Page != null) Page.RegisterRequiresRaiseEvent(this); }
+        public BackgroundImage BackgroundImage { get; } = new BackgroundImage();
     }
 
     /// <summary>File upload: an input of type file; FileUploadComplete is raised for each posted file.</summary>

@@ -17,7 +17,7 @@ namespace DevExpress.Web
 
     public class Paddings { public Unit Padding { get; set; } public Unit PaddingLeft { get; set; } public Unit PaddingRight { get; set; } public Unit PaddingTop { get; set; } public Unit PaddingBottom { get; set; } }
     public class BorderSettings { public BorderStyle BorderStyle { get; set; } public Unit BorderWidth { get; set; } public System.Drawing.Color BorderColor { get; set; } }
-    public class AppearanceStyle : TableItemStyle { public Paddings Paddings { get; } = new Paddings(); public BorderSettings Border { get; } = new BorderSettings(); }
+    public class AppearanceStyle : TableItemStyle { public Paddings Paddings { get; } = new Paddings(); public BorderSettings Border { get; } = new BorderSettings(); public new DevExpress.Utils.DefaultBoolean Wrap { get { return base.Wrap ? DevExpress.Utils.DefaultBoolean.True : DevExpress.Utils.DefaultBoolean.False; } set { base.Wrap = value != DevExpress.Utils.DefaultBoolean.False; } } }
     public class EditPropertiesBase { public string DisplayFormatString { get; set; } public object DataSource { get; set; } public string TextField { get; set; } public string ValueField { get; set; } }
     public class GridViewDataColumnSettings { public DevExpress.Utils.DefaultBoolean AllowHeaderFilter { get; set; } public DevExpress.Utils.DefaultBoolean AllowSort { get; set; } public DevExpress.Utils.DefaultBoolean AllowAutoFilter { get; set; } }
 
@@ -93,7 +93,7 @@ namespace DevExpress.Web
 
     public class GridViewBehaviorSettings { public bool AllowGroup { get; set; } = true; public bool AllowFocusedRow { get; set; } public bool AllowSort { get; set; } = true; public bool AllowSelectSingleRowOnly { get; set; } public bool AllowSelectByRowClick { get; set; } }
     public class GridViewTextSettings { public string EmptyDataRow { get; set; } }
-    public class GridViewSettings { public bool ShowFooter { get; set; } public bool ShowPreview { get; set; } public bool ShowColumnHeaders { get; set; } = true; public int VerticalScrollableHeight { get; set; } public GridLines GridLines { get; set; } }
+    public class GridViewSettings { public bool ShowFooter { get; set; } public bool ShowPreview { get; set; } public bool ShowColumnHeaders { get; set; } = true; public int VerticalScrollableHeight { get; set; } public GridLines GridLines { get; set; } public GridViewStatusBarMode ShowFilterBar { get; set; } }
     public class GridViewBatchEditSettings { public GridViewBatchEditMode EditMode { get; set; } }
     public class GridViewEditingSettings { public int EditFormColumnCount { get; set; } = 2; public GridViewEditingMode Mode { get; set; } public GridViewBatchEditSettings BatchEditSettings { get; } = new GridViewBatchEditSettings(); }
     public class GridViewPagerSettings { public int PageSize { get; set; } = 10; public PagerMode Mode { get; set; } }

@@ -42,6 +42,7 @@ namespace DevExpress.Web.ASPxSpreadsheet
         public void New() { Content = null; }
         public void Save() { Office.DocumentManager.RaiseAutoSaving(new Office.SpreadsheetDocumentInfo { DocumentId = DocumentId, Modified = true, Content = Content }); }
         public byte[] SaveCopy(object format) { return Content; }
+        public void Open(string path) { Open(path, null, () => System.IO.File.ReadAllBytes(path)); }
     }
 }
 
@@ -63,6 +64,7 @@ namespace DevExpress.Web.ASPxRichEdit
         public void New() { Content = null; }
         public void Save() { Office.DocumentManager.RaiseAutoSaving(new Office.RichEditDocumentInfo { DocumentId = DocumentId, Modified = true, Content = Content }); }
         public byte[] SaveCopy(object format) { return Content; }
+        public void Open(string path) { Open(path, null, () => System.IO.File.ReadAllBytes(path)); }
     }
 }
 
@@ -119,7 +121,25 @@ namespace DevExpress.XtraReports.Web
 
 namespace DevExpress.XtraCharts.Web
 {
-    public class WebChartControl : DevExpress.Web.ASPxWebControl { }
+    /// <summary>The chart: its data bound by DataSource, rendered as a table of arguments and values; a printable link prints the same table.</summary>
+    public class WebChartControl : DevExpress.Web.ASPxWebControl, DevExpress.XtraCharts.Native.IChartContainer, DevExpress.XtraPrinting.IBasePrintable
+    {
+        public object DataSource { get; set; }
+        public object Chart { get { return this; } }
+        protected override void RenderContents(System.Web.UI.HtmlTextWriter writer)
+        {
+            var table = DataSource as System.Data.DataTable;
+            if (table == null) return;
+            writer.RenderBeginTag(System.Web.UI.HtmlTextWriterTag.Table);
+            foreach (System.Data.DataRow r in table.Rows)
+            {
+                writer.RenderBeginTag(System.Web.UI.HtmlTextWriterTag.Tr);
+                for (int c = 0; c < table.Columns.Count && c < 2; c++) { writer.RenderBeginTag(System.Web.UI.HtmlTextWriterTag.Td); writer.WriteEncodedText(System.Convert.ToString(r[c])); writer.RenderEndTag(); }
+                writer.RenderEndTag();
+            }
+            writer.RenderEndTag();
+        }
+    }
 }
 
 namespace DevExpress.Web.Office

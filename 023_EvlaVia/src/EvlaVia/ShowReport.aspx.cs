@@ -797,6 +797,14 @@ namespace EvlaVia
 			GetData();
 			GetChart();
 		}
+        /// <summary>The charts show the report's data as the grid does; the second one the data set's second table.</summary>
+        public void GetChart()
+        {
+            DataSet ds = GetData();
+            WebChartControl1.DataSource = ds.Tables.Count > 0 ? ds.Tables[0] : null;
+            WebChartControl1.DataBind();
+            if (WebChartControl2 != null) { WebChartControl2.DataSource = ds.Tables.Count > 1 ? ds.Tables[1] : null; WebChartControl2.DataBind(); }
+        }
         /// <summary>
         /// A link with no content of its own that inserts a page break at its position, used to
         /// separate charts and grids in the composite document.

@@ -75,25 +75,25 @@ namespace EvlaVia
                     switch (cmbLocation.SelectedIndex)
                     {
                         case 0:
-                            ((JalraVex.MelranexWorkflow.WFStepTransitions)Session["OBJTRANS"]).SIGNATURELOCATION = SignatureLocation.TOPLEFT;
+                            ((JalraVex.MelranexWorkflow.WFStepTransitions)Session["OBJTRANS"]).SIGNATURELOCATION = SignatureLocation.TopLeft;
                             break;
                         case 1:
-                            ((JalraVex.MelranexWorkflow.WFStepTransitions)Session["OBJTRANS"]).SIGNATURELOCATION = SignatureLocation.TOPCENTER;
+                            ((JalraVex.MelranexWorkflow.WFStepTransitions)Session["OBJTRANS"]).SIGNATURELOCATION = SignatureLocation.TopMiddle;
                             break;
                         case 2:
-                            ((JalraVex.MelranexWorkflow.WFStepTransitions)Session["OBJTRANS"]).SIGNATURELOCATION = SignatureLocation.TOPRIGHT;
+                            ((JalraVex.MelranexWorkflow.WFStepTransitions)Session["OBJTRANS"]).SIGNATURELOCATION = SignatureLocation.TopRight;
                             break;
                         case 3:
-                            ((JalraVex.MelranexWorkflow.WFStepTransitions)Session["OBJTRANS"]).SIGNATURELOCATION = SignatureLocation.BOTTOMLEFT;
+                            ((JalraVex.MelranexWorkflow.WFStepTransitions)Session["OBJTRANS"]).SIGNATURELOCATION = SignatureLocation.BottomLeft;
                             break;
                         case 4:
-                            ((JalraVex.MelranexWorkflow.WFStepTransitions)Session["OBJTRANS"]).SIGNATURELOCATION = SignatureLocation.BOTTOMCENTER;
+                            ((JalraVex.MelranexWorkflow.WFStepTransitions)Session["OBJTRANS"]).SIGNATURELOCATION = SignatureLocation.BottomMiddle;
                             break;
                         case 5:
-                            ((JalraVex.MelranexWorkflow.WFStepTransitions)Session["OBJTRANS"]).SIGNATURELOCATION = SignatureLocation.BOTTOMRIGHT;
+                            ((JalraVex.MelranexWorkflow.WFStepTransitions)Session["OBJTRANS"]).SIGNATURELOCATION = SignatureLocation.BottomRight;
                             break;
                         default:
-                            ((JalraVex.MelranexWorkflow.WFStepTransitions)Session["OBJTRANS"]).SIGNATURELOCATION = SignatureLocation.BOTTOMRIGHT;
+                            ((JalraVex.MelranexWorkflow.WFStepTransitions)Session["OBJTRANS"]).SIGNATURELOCATION = SignatureLocation.BottomRight;
                             break;
                     }
                     e.Result = "OK";

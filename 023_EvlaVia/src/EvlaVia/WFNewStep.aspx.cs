@@ -285,7 +285,7 @@ namespace EvlaVia
                             // apply.
                             switch (objWFSteps.AUTOTRANSFLG)
                             {
-                                case AutomaticTransitionFlag.NoAction:
+                                case AutomaticTransitionFlag.NoActionTaken:
                                     rdAutoTransFlg3.Checked = false;
                                     rdAutoTransFlg2.Checked = false;
                                     rdAutoTransFlg1.Checked = true;
@@ -297,7 +297,7 @@ namespace EvlaVia
                                     glkpAutoTransElse.ClientEnabled = false;
                                     glkpAutoTransElse.Value = "";
                                     break;
-                                case AutomaticTransitionFlag.Condition:
+                                case AutomaticTransitionFlag.MatchIndexCriteria:
                                     rdAutoTransFlg1.Checked = false;
                                     rdAutoTransFlg3.Checked = false;
                                     rdAutoTransFlg2.Checked = true;
@@ -308,7 +308,7 @@ namespace EvlaVia
                                     txtIndexValue.ClientEnabled = true;
                                     glkpAutoTransElse.ClientEnabled = true;
                                     break;
-                                case AutomaticTransitionFlag.Forever:
+                                case AutomaticTransitionFlag.Digitalsigned:
                                     rdAutoTransFlg2.Checked = false;
                                     rdAutoTransFlg1.Checked = false;
                                     rdAutoTransFlg3.Checked = true;
@@ -750,15 +750,15 @@ namespace EvlaVia
                 // If no flag radio is checked, AUTOTRANSFLG keeps its previous value.
                 if (rdAutoTransFlg1.Checked)
                 {
-                    ((WFSteps)Session["OBJSTEP"]).AUTOTRANSFLG = AutomaticTransitionFlag.NoAction;
+                    ((WFSteps)Session["OBJSTEP"]).AUTOTRANSFLG = AutomaticTransitionFlag.NoActionTaken;
                 }
                 else if (rdAutoTransFlg2.Checked)
                 {
-                    ((WFSteps)Session["OBJSTEP"]).AUTOTRANSFLG = AutomaticTransitionFlag.Condition;
+                    ((WFSteps)Session["OBJSTEP"]).AUTOTRANSFLG = AutomaticTransitionFlag.MatchIndexCriteria;
                 }
                 else if (rdAutoTransFlg3.Checked)
                 {
-                    ((WFSteps)Session["OBJSTEP"]).AUTOTRANSFLG = AutomaticTransitionFlag.Forever;
+                    ((WFSteps)Session["OBJSTEP"]).AUTOTRANSFLG = AutomaticTransitionFlag.Digitalsigned;
                 }
                 ((WFSteps)Session["OBJSTEP"]).AUTOTRANSDAYS = Convert.ToInt16(spinAutoTransDays.Value);
                 ((WFSteps)Session["OBJSTEP"]).AUTOTRANSINDEXES = cmbIndex.Value == null ? "" : cmbIndex.Value.ToString();
@@ -768,14 +768,14 @@ namespace EvlaVia
                 // outside this range leaves the previous condition unchanged.
                 if (cmbCondition.Value == null)
                 {
-                    ((WFSteps)Session["OBJSTEP"]).AUTOTRANSINDEXCONDITION = AutomaticTransitionCondition.Is;
+                    ((WFSteps)Session["OBJSTEP"]).AUTOTRANSINDEXCONDITION = AutomaticTransitionCondition.EqualTo;
                 }
                 else
                 {
                     switch (Convert.ToInt16(cmbCondition.Value))
                     {
                         case 0:
-                            ((WFSteps)Session["OBJSTEP"]).AUTOTRANSINDEXCONDITION = AutomaticTransitionCondition.Is;
+                            ((WFSteps)Session["OBJSTEP"]).AUTOTRANSINDEXCONDITION = AutomaticTransitionCondition.EqualTo;
                             break;
                         case 1:
                             ((WFSteps)Session["OBJSTEP"]).AUTOTRANSINDEXCONDITION = AutomaticTransitionCondition.GreaterThan;
@@ -784,21 +784,21 @@ namespace EvlaVia
                             ((WFSteps)Session["OBJSTEP"]).AUTOTRANSINDEXCONDITION = AutomaticTransitionCondition.LessThan;
                             break;
                         case 3:
-                            ((WFSteps)Session["OBJSTEP"]).AUTOTRANSINDEXCONDITION = AutomaticTransitionCondition.GreaterThanOrEqual;
+                            ((WFSteps)Session["OBJSTEP"]).AUTOTRANSINDEXCONDITION = AutomaticTransitionCondition.GreaterThanEqualTo;
                             break;
                         case 4:
-                            ((WFSteps)Session["OBJSTEP"]).AUTOTRANSINDEXCONDITION = AutomaticTransitionCondition.LessThanOrEqual;
+                            ((WFSteps)Session["OBJSTEP"]).AUTOTRANSINDEXCONDITION = AutomaticTransitionCondition.LessThanEqualTo;
                             break;
                         case 5:
                             ((WFSteps)Session["OBJSTEP"]).AUTOTRANSINDEXCONDITION = AutomaticTransitionCondition.Contains;
                             break;
                         case 6:
-                            ((WFSteps)Session["OBJSTEP"]).AUTOTRANSINDEXCONDITION = AutomaticTransitionCondition.IsNot;
+                            ((WFSteps)Session["OBJSTEP"]).AUTOTRANSINDEXCONDITION = AutomaticTransitionCondition.NotEqualTo;
                             break;
                     }
                 }
 
-                ((WFSteps)Session["OBJSTEP"]).AUTOTRANSMODE = AutomaticTransitionMode.FirstTransitionOfParticipant;
+                ((WFSteps)Session["OBJSTEP"]).AUTOTRANSMODE = AutomaticTransitionMode.NextTransition;
                 ((WFSteps)Session["OBJSTEP"]).AUTOTRANSTO = glkpAutoTransTo.Value == null ? "" : glkpAutoTransTo.Value.ToString();
                 // The else target is kept only for the Condition flag. Its Value is read without a
                 // null check on this path.
@@ -821,7 +821,7 @@ namespace EvlaVia
                 // to tab 0.
                 foreach (WFStepTransitions trans in ((WFSteps)Session["OBJSTEP"]).STEPTRANSITIONS)
                 {
-                    if (trans.TRANSOCCURSWHEN == TransOccursWhen.NoUserSpecifiedOutcome)
+                    if (trans.TRANSOCCURSWHEN == TransOccursWhen.XParticipants)
                     {
                         WFSteps _tempStep = (WFSteps)Session["OBJSTEP"];
                         if (trans.ValidateParticipantCount(ref _tempStep) == false)
@@ -1630,7 +1630,7 @@ namespace EvlaVia
 
                         dynamic st = ((Workflow)Session["OBJWF"]).Steps
                                                 .AsEnumerable()
-                                                .Where(u => TransList.Contains(u.AUTOTRANSTO) & u.ENABLEAUTOTRANSITION & u.AUTOTRANSMODE == AutomaticTransitionMode.FirstTransitionOfParticipant)
+                                                .Where(u => TransList.Contains(u.AUTOTRANSTO) & u.ENABLEAUTOTRANSITION & u.AUTOTRANSMODE == AutomaticTransitionMode.NextTransition)
                                                 .Select(u => u.STEPID);
                         // The LINQ query is never null, so this block always runs. The loop body
                         // runs only when at least one matching step exists.

@@ -927,7 +927,7 @@ namespace EvlaVia
             try
             {
                 DataTable dtData = new DataTable();
-                dtData = ((Workflow)Session["OBJWF"]).GetWorkflowData(DataFillFormat.clsBLWorkflow);
+                dtData = ((Workflow)Session["OBJWF"]).GetWorkflowData(DataFillFormat.DropdownFormat);
 
                 DataRow drTmp = dtData.NewRow();
 

@@ -424,12 +424,12 @@ namespace EvlaVia
                             objStep.REMINDUNIT = JalraVex.ReminderUnit.Days;
                             objStep.PREVENTDELEGATE = false;
                             objStep.ENABLEAUTOTRANSITION = false;
-                            objStep.AUTOTRANSFLG = JalraVex.AutomaticTransitionFlag.ToFlag;
+                            objStep.AUTOTRANSFLG = JalraVex.AutomaticTransitionFlag.NoActionTaken;
                             objStep.AUTOTRANSDAYS = 0;
                             objStep.AUTOTRANSINDEXES = "";
                             objStep.AUTOTRANSINDEXVAL = "";
-                            objStep.AUTOTRANSINDEXCONDITION = JalraVex.AutomaticTransitionCondition.ContinueOtherwise;
-                            objStep.AUTOTRANSMODE=JalraVex.AutomaticTransitionMode.Before;
+                            objStep.AUTOTRANSINDEXCONDITION = JalraVex.AutomaticTransitionCondition.EqualTo;
+                            objStep.AUTOTRANSMODE=JalraVex.AutomaticTransitionMode.NextTransition;
                             objStep.AUTOTRANSTO = "";
                             objStep.AUTOTRANSELSE = "";
                             objStep.ENABLEOVERDUENOTIFICATION = false;
@@ -921,10 +921,10 @@ namespace EvlaVia
                 switch (Session["OPMODEWF"].ToString())
                 {
                     case "N":
-                        wfResult = ((JalraVex.MelranexWorkflow.Workflow)Session["OBJWF"]).SaveWorkflow(JalraVex.SaveMode.New, ref objThisWF);
+                        wfResult = ((JalraVex.MelranexWorkflow.Workflow)Session["OBJWF"]).SaveWorkflow(JalraVex.SaveMode.Insert, ref objThisWF);
                         break;
                     case "E":
-                        wfResult = ((JalraVex.MelranexWorkflow.Workflow)Session["OBJWF"]).SaveWorkflow(JalraVex.SaveMode.Edit, ref objThisWF);
+                        wfResult = ((JalraVex.MelranexWorkflow.Workflow)Session["OBJWF"]).SaveWorkflow(JalraVex.SaveMode.Update, ref objThisWF);
                         break;
                 }
                 Session["OBJWF"] = objThisWF;
@@ -936,11 +936,11 @@ namespace EvlaVia
                         objStep.WFID = ((JalraVex.MelranexWorkflow.Workflow)Session["OBJWF"]).WFID;
                         if (objStep.TRANSTYPE == "N")
                         {
-                            stepResult = objStep.SaveSteps(JalraVex.SaveMode.New, ref objStep);
+                            stepResult = objStep.SaveSteps(JalraVex.SaveMode.Insert, ref objStep);
                         }
                         else if (objStep.TRANSTYPE == "E")
                         {
-                            stepResult = objStep.SaveSteps(JalraVex.SaveMode.Edit, ref objStep);
+                            stepResult = objStep.SaveSteps(JalraVex.SaveMode.Update, ref objStep);
                         }
                         if (!stepResult)
                         {
@@ -953,11 +953,11 @@ namespace EvlaVia
                             objTrans.STEPID = objStep.STEPID;
                             if (objTrans.TRANSTYPE == "N")
                             {
-                                transResult = objTrans.SaveTransitions(JalraVex.SaveMode.New,ref objTrans);
+                                transResult = objTrans.SaveTransitions(JalraVex.SaveMode.Insert,ref objTrans);
                             }
                             else if (objTrans.TRANSTYPE == "E")
                             {
-                                transResult = objTrans.SaveTransitions(JalraVex.SaveMode.Edit, ref objTrans);
+                                transResult = objTrans.SaveTransitions(JalraVex.SaveMode.Update, ref objTrans);
                             }
                             else if (objTrans.TRANSTYPE == "D")
                             {

@@ -153,12 +153,12 @@ namespace EvlaVia
                 objNewStep.REMINDUNIT = ReminderUnit.Days;
                 objNewStep.PREVENTDELEGATE = false;
                 objNewStep.ENABLEAUTOTRANSITION = false;
-                objNewStep.AUTOTRANSFLG = AutomaticTransitionFlag.Never;
+                objNewStep.AUTOTRANSFLG = AutomaticTransitionFlag.NoActionTaken;
                 objNewStep.AUTOTRANSDAYS = 0;
                 objNewStep.AUTOTRANSINDEXES = "";
                 objNewStep.AUTOTRANSINDEXVAL = "";
-                objNewStep.AUTOTRANSINDEXCONDITION = AutomaticTransitionCondition.Equals;
-                objNewStep.AUTOTRANSMODE = AutomaticTransitionMode.TransitionToStep;
+                objNewStep.AUTOTRANSINDEXCONDITION = AutomaticTransitionCondition.EqualTo;
+                objNewStep.AUTOTRANSMODE = AutomaticTransitionMode.NextTransition;
                 objNewStep.AUTOTRANSTO = "";
                 objNewStep.AUTOTRANSELSE = "";
                 objNewStep.ENABLEOVERDUENOTIFICATION = false;
@@ -402,7 +402,7 @@ namespace EvlaVia
                             string autotransTo = null;
                             // Any mode other than TransitionToStep is shown as cancelling the
                             // workflow, not as a target step name.
-                            if (wfs.AUTOTRANSMODE == AutomaticTransitionMode.TransitionToStep)
+                            if (wfs.AUTOTRANSMODE == AutomaticTransitionMode.NextTransition)
                                 autotransTo = wfs.AUTOTRANSTONAME;
                             else
                                 autotransTo = Resources.Resource.tipStep_WFCancelled;
@@ -411,13 +411,13 @@ namespace EvlaVia
                             // tooltip then has one line fewer.
                             switch (wfs.AUTOTRANSFLG)
                             {
-                                case AutomaticTransitionFlag.Never:
+                                case AutomaticTransitionFlag.NoActionTaken:
                                     TTP.Append(string.Format(Resources.Resource.tipStep_AutoTransition, TitleValueSep + string.Format(Resources.Resource.tipStep_AutoTransitionVal0, autotransTo))).Append("♠");
                                     break;
-                                case AutomaticTransitionFlag.AfterDays:
+                                case AutomaticTransitionFlag.MatchIndexCriteria:
                                     TTP.Append(string.Format(Resources.Resource.tipStep_AutoTransition, TitleValueSep + string.Format(Resources.Resource.tipStep_AutoTransitionVal1, autotransTo))).Append("♠");
                                     break;
-                                case AutomaticTransitionFlag.OnSpecificDate:
+                                case AutomaticTransitionFlag.Digitalsigned:
                                     TTP.Append(string.Format(Resources.Resource.tipStep_AutoTransition, TitleValueSep + string.Format(Resources.Resource.tipStep_AutoTransitionVal2, autotransTo))).Append("♠");
                                     break;
                             }
@@ -749,7 +749,7 @@ namespace EvlaVia
             {
                 foreach (WFSteps wfs in ((Workflow)HttpContext.Current.Session["OBJWF"]).Steps)
                 {
-                    if (wfs.ENABLEAUTOTRANSITION && wfs.AUTOTRANSMODE == AutomaticTransitionMode.TransitionToStep && wfs.AUTOTRANSTO == transid)
+                    if (wfs.ENABLEAUTOTRANSITION && wfs.AUTOTRANSMODE == AutomaticTransitionMode.NextTransition && wfs.AUTOTRANSTO == transid)
                     {
                         return Resources.messages.SW31;
                     }

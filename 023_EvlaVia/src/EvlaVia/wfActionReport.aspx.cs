@@ -255,6 +255,13 @@ namespace EvlaVia
             }
         }
 
+        /// <summary>The chart of the transitions taken: one point per transition (TRANSITIONNAME, PROCESSCOUNT).</summary>
+        private void CreateChart(DataTable dt)
+        {
+            WebChartControl1.DataSource = dt;
+            WebChartControl1.DataBind();
+        }
+
         private void ExportAndPrint()
         {
             try

@@ -100,6 +100,23 @@ namespace DevExpress.XtraPrinting
         }
         public void ShowPreview() { if (PrintingSystem.Lines.Count == 0) CreateDocument(); ((PrintingSystem)PrintingSystem).PreviewFormEx.Show(); }
         public void ShowPreviewDialog() { if (PrintingSystem.Lines.Count == 0) CreateDocument(); ((PrintingSystem)PrintingSystem).PreviewFormEx.ShowDialog(); }
+        public DevExpress.Drawing.Printing.DXPaperKind PaperKind { get { return PrintingSystem.PageSettings.PaperKind; } set { PrintingSystem.PageSettings.PaperKind = value; } }
+        public void CreateDocument(bool buildForInstantPreview) { CreateDocument(); CreateDetail(new BrickGraphics { PrintingSystem = PrintingSystem }); }
+        /// <summary>The print dialog: no printer is set up here, so nothing is printed.</summary>
+        public void PrintDlg() { }
+        public void ExportToPdf(Stream stream) { Document().ExportToPdf(stream); }
+        public void ExportToCsv(Stream stream) { string f = Path.GetTempFileName(); Document().ExportToCsv(f); Copy(f, stream); }
+        public void ExportToXls(Stream stream) { ExportToXlsx(stream); }
+        public void ExportToXlsx(Stream stream) { string f = Path.GetTempFileName(); Document().ExportToXlsx(f); Copy(f, stream); }
+        public void ExportToRtf(Stream stream)
+        {
+            var rtf = new StringBuilder(@"{\rtf1\ansi ");
+            foreach (string l in Document().Lines) { foreach (char c in l) rtf.Append(c == '\\' || c == '{' || c == '}' ? "\\" + c : c > 127 ? "\\u" + (int)c + "?" : c == '\t' ? "\\tab " : c.ToString()); rtf.Append("\\par "); }
+            byte[] b = Encoding.ASCII.GetBytes(rtf.Append("}").ToString());
+            stream.Write(b, 0, b.Length);
+        }
+        PrintingSystemBase Document() { if (PrintingSystem.Lines.Count == 0) CreateDocument(); return PrintingSystem; }
+        static void Copy(string file, Stream stream) { byte[] b = File.ReadAllBytes(file); File.Delete(file); stream.Write(b, 0, b.Length); }
     }
     public class Link : LinkBase { }
 
@@ -190,5 +207,6 @@ namespace DevExpress.XtraPrintingLinks
         public CompositeLink(XtraPrinting.PrintingSystemBase ps) { PrintingSystem = ps; }
         public List<XtraPrinting.LinkBase> Links { get; } = new List<XtraPrinting.LinkBase>();
         internal override IEnumerable<string> Content() { return Links.SelectMany(l => l.Content().Concat(new[] { "" })); }
+        public int BreakSpace { get; set; }
     }
 }

@@ -59,12 +59,13 @@ namespace DevExpress.Drawing
         public string Name { get; }
         public float Size { get; }
         public DXFontStyle Style { get; }
+        public static implicit operator System.Drawing.Font(DXFont font) { return font == null ? null : new System.Drawing.Font(font.Name, font.Size, (System.Drawing.FontStyle)(int)font.Style); }
     }
 }
 
 namespace DevExpress.XtraPrinting
 {
-    public class BrickGraphics { }
+    public class BrickGraphics { public PrintingSystemBase PrintingSystem { get; internal set; } }
     public class BrickStyle
     {
         public float BorderWidth { get; set; }

@@ -62,6 +62,7 @@ namespace DevExpress.Spreadsheet
             return Values.Where(p => { string s = Convert.ToString(p.Value); return options.MatchEntireCellContents ? string.Equals(s, text, cmp) : s.IndexOf(text, cmp) >= 0; })
                 .Select(p => new Cell(this, (int)(p.Key >> 16), (int)(p.Key & 0xFFFF))).ToList();
         }
+        public CellCollection Cells { get { return new CellCollection(this); } }
     }
 
     public class WorksheetCollection : IEnumerable<Worksheet>
