@@ -86,3 +86,8 @@ GO
 -- 023 (NewCabinet, clsAudit): the default audit template AT00000000 with the events 015's Server Manager gives it.
 INSERT INTO AUDITTEMPLATE (AUDITTEMPID, AUDITFLG) VALUES ('AT00000000', '00000010000110111101001000000')
 GO
+-- 023: the everyone group: NewUser puts each new user in it ("blnaddevryonegroup"), a new workflow's initiators
+-- start with it (WFNewWorkflow), Users_Groups and NewGroup keep it from being deleted or listed.
+INSERT INTO GROUPMASTER (GROUPID, GROUPNAME) VALUES ('GR0000', 'Everyone')
+
+GO

@@ -1181,7 +1181,7 @@ namespace EvlaVia
                 List<WFStepTransitions> lstOrders4 = (List<WFStepTransitions>)ViewState["WFTRANS"];
                 nextSteps = lstOrders4.Find(m => m.TRANSID == TransID).MOVESTOSTEP;
 
-                if (nextSteps == "")
+                if (string.IsNullOrEmpty(nextSteps))
                 {
                     NextStepParti.Visible = false;
                     lblCompletesWF.Visible = true;
