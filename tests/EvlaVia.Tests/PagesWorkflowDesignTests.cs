@@ -1,0 +1,108 @@
+using System.Collections.Generic;
+using System.Net;
+using System.Net.Http;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>The workflow design pages over HTTP: a new workflow with a step and a transition, started on a document
+    /// and acted on; then the rules the design pages check.</summary>
+    [Collection("site")]
+    public class PagesWorkflowDesignTests
+    {
+        readonly SiteFixture site;
+        readonly HttpClient http;
+        public PagesWorkflowDesignTests(SiteFixture site)
+        {
+            this.site = site;
+            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer(), AllowAutoRedirect = false }) { Timeout = System.TimeSpan.FromMinutes(5) };
+            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
+        }
+
+        object Sql(string sql)
+        {
+            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
+            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
+            {
+                c.Open();
+                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
+            }
+        }
+
+        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
+
+        string Get(string page) { return http.GetStringAsync(site.Url + page).Result; }
+
+        string Post(string page, string html, Dictionary<string, string> values)
+        {
+            // the page's hidden fields go back as the browser sends them
+            foreach (Match m in Regex.Matches(html, "<input type=\"hidden\" id=\"[^\"]*\" name=\"([^\"]*)\" value=\"([^\"]*)\""))
+                if (!values.ContainsKey(m.Groups[1].Value)) values[m.Groups[1].Value] = WebUtility.HtmlDecode(m.Groups[2].Value);
+            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
+            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
+            return http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result;
+        }
+
+        void LogIn()
+        {
+            string page0 = Get("Default.aspx");
+            Post("Default.aspx", page0, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
+            Get("Main.aspx");   // the explorer opens the workflow library's connection, as the program does
+        }
+
+        [Fact]
+        public void AUserDesignsAWorkflowWithAStepAndATransitionAndStartsItOnADocument()
+        {
+            LogIn();
+            Sql("UPDATE USERMASTER SET FULLNAME = 'Site Administrator' WHERE USERID = 'UR0001'");
+            const string wf = "WFNewWorkflow.aspx?MODE=N";
+            string form = Get(wf);
+            form = Post(wf, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "CREATESTEPS##Review" }, { "txtWFName", "Contract review" } });
+            string stepId = Regex.Match(form, "data-field=\"STEPID\">([^<]+)<").Groups[1].Value;
+            Assert.Contains(">Review<", form);
+            // the step: its participant and a transition that completes the workflow
+            string stepPage = "WFNewStep.aspx?MODE=E&STEPID=" + stepId;
+            string step = Get(stepPage);
+            step = Post(stepPage, step, new Dictionary<string, string> { { "__EVENTARGUMENT", "AddUser::UR0001::Site Administrator::admin@example.com::STEPPARTICIPANTS" }, { "txtStepName", "Review" } });
+            string trans = Get("WFNewTransition.aspx?MODE=N");
+            string saved = Post("WFNewTransition.aspx?MODE=N", trans, new Dictionary<string, string> { { "__EVENTARGUMENT", "SAVETRANS" }, { "txtActionName", "Approve" }, { "chkCompletesWF", "chkCompletesWF" }, { "__Page$When", "rdTransOccursWhen1" } });
+            Assert.Contains("CloseTransPage('T')", saved);
+            step = Post(stepPage, step, new Dictionary<string, string> { { "__EVENTARGUMENT", "SAVETRANS" }, { "txtStepName", "Review" } });
+            Assert.Contains(">Approve<", step);
+            Post(stepPage, step, new Dictionary<string, string> { { "__EVENTTARGET", "ASPxCallbackPanel1" }, { "__EVENTARGUMENT", "" }, { "txtStepName", "Review" }, { "txtInstructions", "Read the contract" } });
+            form = Post(wf, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SAVESTEP" }, { "txtWFName", "Contract review" } });
+            Assert.Contains(">Site Administrator<", form);   // the step's participant
+            string done = Post(wf, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SAVEWORKFLOW" }, { "txtWFName", "Contract review" }, { "txtWFDesc1", "Review of a contract" } });
+            Assert.Contains("CloseWorkflowPage('T')", done);
+            string wfId = (string)Sql("SELECT WFID FROM WFMASTER WHERE WFNAME = 'Contract review'");
+            Assert.Equal("UR0001", Sql("SELECT PARTICIPANTS FROM WFSTEPS WHERE WFID = '" + wfId + "' AND STEPNAME = 'Review'"));
+            Assert.Equal("Approve", Sql("SELECT T.ACTIONNAME FROM WFSTEPTRANSITIONS T INNER JOIN WFSTEPS S ON S.STEPID = T.STEPID WHERE S.WFID = '" + wfId + "' AND T.COMPLETESWF = 1"));
+            // started on a document, its participant takes the transition and the workflow is completed
+            string start = "WFInitiate.aspx?WFID=" + wfId + "&DOCID=FL00000001";
+            string started = Post(start, Get(start), new Dictionary<string, string> { { "__EVENTARGUMENT", "COMMIT" }, { "txtComments", "Please review" } });
+            Assert.Contains("parent.update_cabinet();", started);
+            string instance = Sql("SELECT INSTANCEID FROM WFINSTANCEMASTER WHERE WFID = '" + wfId + "'").ToString();
+            string transId = (string)Sql("SELECT T.TRANSID FROM WFSTEPTRANSITIONS T INNER JOIN WFSTEPS S ON S.STEPID = T.STEPID WHERE S.WFID = '" + wfId + "'");
+            string process = "WFProcess.aspx?WFID=" + instance + "&TREETAG=WFLOWATM";
+            Post(process, Get(process), new Dictionary<string, string> { { "__EVENTARGUMENT", "COMMIT##" + transId + "##" }, { "txtComment", "Approved" } });
+            Assert.Equal(true, Sql("SELECT COMPLETED FROM WFINSTANCEMASTER WHERE INSTANCEID = " + instance));
+        }
+
+        [Fact]
+        public void TheDesignPagesRefuseDuplicateStepNamesAndAWorkflowWithoutAWayToItsEnd()
+        {
+            LogIn();
+            const string wf = "WFNewWorkflow.aspx?MODE=N";
+            string form = Get(wf);
+            string dup = Post(wf, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "CREATESTEPS##Check,check" }, { "txtWFName", "Twice" } });
+            Assert.Contains("alert('Each step needs a name of its own.')", dup);   // step names are compared without case
+            Assert.DoesNotContain("data-field=\"STEPNAME\">Check<", dup);
+            // a step without a transition: the design check names it and nothing is saved
+            form = Post(wf, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "CREATESTEPS##Check" }, { "txtWFName", "Untidy" } });
+            string refused = Post(wf, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SAVEWORKFLOW" }, { "txtWFName", "Untidy" } });
+            Assert.Contains("ConfirmValidate('SI♠Check')", refused);
+            Assert.Equal(0, Sql("SELECT COUNT(*) FROM WFMASTER WHERE WFNAME = 'Untidy'"));
+        }
+    }
+}
