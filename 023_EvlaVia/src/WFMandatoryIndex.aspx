@@ -1,0 +1,18 @@
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="EvlaVia.WFMandatoryIndex" %>
+<%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
+<%-- The indexes a transition requires (WFMandatoryIndex.aspx?SELVAL=<profile>♠<property ids>): a profile and the
+     ticked properties of it; the choice goes back to WFNewTransition by client script (not here). --%>
+<!DOCTYPE html>
+<html xmlns="http://www.w3.org/1999/xhtml">
+<head runat="server"><title>Mandatory indexes</title><link rel="stylesheet" href="css/site.css" /></head>
+<body>
+<form id="form1" runat="server">
+  <asp:ScriptManager ID="ScriptManager1" runat="server" />
+  <dx:ASPxLabel ID="ASPxLabel1" runat="server" Text="Profile" /> <dx:ASPxComboBox ID="ddlProfile" runat="server" />
+  <dx:ASPxLabel ID="ASPxLabel2" runat="server" Text="Indexes" />
+  <asp:UpdatePanel ID="UpdateTab" runat="server" UpdateMode="Conditional"><ContentTemplate><dx:ASPxCheckBoxList ID="chkIndex" runat="server" /></ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxButton ID="btnSave" runat="server" Text="OK" AutoPostBack="false" />
+  <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" />
+</form>
+</body>
+</html>
