@@ -31,7 +31,7 @@ namespace DevExpress.Web.Office
 namespace DevExpress.Web.ASPxSpreadsheet
 {
     /// <summary>The spreadsheet editor: the opened document's bytes are kept; Save hands them to the auto-saving handler.</summary>
-    public class ASPxSpreadsheet : ASPxWebControl
+    public class ASPxSpreadsheet : ASPxWebControl, System.Web.UI.IPostBackEventHandler
     {
         public byte[] Content { get; private set; }
         public object DocumentFormat { get; private set; }
@@ -43,6 +43,8 @@ namespace DevExpress.Web.ASPxSpreadsheet
         public void Save() { Office.DocumentManager.RaiseAutoSaving(new Office.SpreadsheetDocumentInfo { DocumentId = DocumentId, Modified = true, Content = Content }); }
         public byte[] SaveCopy(object format) { return Content; }
         public void Open(string path) { Open(path, null, () => System.IO.File.ReadAllBytes(path)); }
+        public event CallbackEventHandlerBase Callback;
+        public void RaisePostBackEvent(string eventArgument) { Callback?.Invoke(this, new CallbackEventArgsBase(eventArgument)); }
     }
 }
 
@@ -52,7 +54,7 @@ namespace DevExpress.Web.ASPxRichEdit
     public class RichEditBehaviorSettings { public DevExpress.XtraRichEdit.DocumentCapability FullScreen { get; set; } }
     public class RichEditSettings { public RichEditBehaviorSettings Behavior { get; } = new RichEditBehaviorSettings(); }
     /// <summary>The rich-text editor: the opened document's bytes are kept; Save hands them to the auto-saving handler.</summary>
-    public class ASPxRichEdit : ASPxWebControl
+    public class ASPxRichEdit : ASPxWebControl, System.Web.UI.IPostBackEventHandler
     {
         public new RichEditClientSideEvents ClientSideEvents { get; } = new RichEditClientSideEvents();
         public byte[] Content { get; private set; }
@@ -65,6 +67,8 @@ namespace DevExpress.Web.ASPxRichEdit
         public void Save() { Office.DocumentManager.RaiseAutoSaving(new Office.RichEditDocumentInfo { DocumentId = DocumentId, Modified = true, Content = Content }); }
         public byte[] SaveCopy(object format) { return Content; }
         public void Open(string path) { Open(path, null, () => System.IO.File.ReadAllBytes(path)); }
+        public event CallbackEventHandlerBase Callback;
+        public void RaisePostBackEvent(string eventArgument) { Callback?.Invoke(this, new CallbackEventArgsBase(eventArgument)); }
     }
 }
 

@@ -1,0 +1,1 @@
+<%@ WebHandler Language="C#" Class="e_Forms.GenerateCaptcha" %>
