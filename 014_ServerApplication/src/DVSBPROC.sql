@@ -3006,3 +3006,16 @@ BEGIN
         VALUES (@DSNNAME, @SERVERNAME, @USERNAME, @PASSWORD, @DATABASENAME, @DSNTYPE)
 END
 GO
+-- The Server Manager's "Do not keep OCR versions" (frmServer.ceOCRVer): the versions the OCR service kept are deleted.
+-- The OCR service (042) keeps a document's content as a version (NEWFILEVERSION, operation OCR) before it writes the
+-- OCRed document over it (OCR_FLAG OCRed, VERSIONOWNER its user UR0000, VERSIONNOTE its note); FILEVERSION itself marks
+-- no version, so the one deleted is the version kept just before a current version that the OCR service made.
+CREATE PROCEDURE OCRVERDELETE @OCRUSER CHAR(6) = 'UR0000', @OCRNOTE NVARCHAR(255) = 'Automatic version created by OCR process',
+    @OCRED INT = 7
+AS
+BEGIN
+    SET NOCOUNT ON;
+    DELETE FROM FILEVERSION WHERE FILEID IN (SELECT C.FILEID + RIGHT('00000' + CONVERT(VARCHAR(5), C.VERSIONS - 1), 5)
+        FROM CONTAINER C WHERE C.VERSIONOWNER = @OCRUSER AND C.VERSIONNOTE = @OCRNOTE AND C.OCR_FLAG = @OCRED AND C.VERSIONS > 1)
+END
+GO

@@ -795,12 +795,11 @@ Partial Public Class frmServer
         FillDocTypes()
     End Sub
 
-    ''' <summary>The help links open the maker's help pages; Online help is the page setup's shortcut opens.</summary>
-    Private Sub lnkHelp_OpenLink(sender As Object, e As DevExpress.XtraEditors.Controls.OpenLinkEventArgs) Handles lnkOnlineHelp.OpenLink, lnkClientConn.OpenLink, lnkIndexingTrouble.OpenLink, lnkOpenSupportticket.OpenLink, lnkOthersRes.OpenLink, lnkWhatsnew.OpenLink, lnkFullText.OpenLink
+    ''' <summary>Online help opens the page of setup's "Server Help" shortcut (fmrser); the other help links open what they hold.</summary>
+    Private Sub lnkHelp_OpenLink(sender As Object, e As DevExpress.XtraEditors.Controls.OpenLinkEventArgs) Handles lnkOnlineHelp.OpenLink
         e.Handled = True
-        Dim page As String = If(sender Is lnkOnlineHelp, "OnlineHelp-SB.html", CType(sender, Control).Name & ".redir.htm")
         Try
-            Process.Start("http://www.help-portal.example/redir/sb/" & page)
+            Process.Start("http://www.help-portal.example/redir/sb/OnlineHelp-SB.html")
         Catch ex As Exception
             WriteLogServer(ex.ToString)
         End Try

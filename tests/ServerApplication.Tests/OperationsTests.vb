@@ -315,4 +315,51 @@ Public Class OperationsTests
         Assert.Equal("1 30", CStr(SqlServerFixture.Scalar("SELECT CAST(COUNT(*) AS VARCHAR(5)) + ' ' + CAST(MAX(FREQUENCYDAY) AS VARCHAR(5)) FROM EMAILALERTFREQUENCY WHERE EMAILALERTID='OP00000001'")))
         f.Dispose()
     End Sub
+
+    ' 2. "Do not keep OCR versions", confirmed twice, deletes the version the OCR service kept before the OCRed
+    ' document it made current; a version a user's check-in kept stays.
+    <Fact>
+    Public Sub NotKeepingOcrVersionsDeletesTheKeptOcrVersions()
+        Exec("INSERT INTO CONTAINER (FILEID,FILENAME,OCR_FLAG,VERSIONS,VERSIONOWNER,VERSIONNOTE) VALUES ('FL00000001','a.pdf',7,2,'UR0000','Automatic version created by OCR process'),('FL00000002','b.pdf',7,2,'UR0001','mine')")
+        Exec("DELETE FROM FILEVERSION; INSERT INTO FILEVERSION (FILEID,VERSION) VALUES ('FL0000000100001',1),('FL0000000200001',1)")
+        Dim f As frmServer = Open()
+        Using b As New Boxes(DialogResult.Yes)
+            b.On(Of frmWarningForm)(Sub(w)
+                                        C(Of CheckEdit)(w, "ceWarning").Checked = True
+                                        C(Of SimpleButton)(w, "cmdDelete").PerformClick()
+                                    End Sub)
+            C(Of CheckEdit)(f, "ceOCRVer").Checked = True
+            b.Dispose()
+            Assert.Equal({New Resources.ResourceManager("Server_Application.messages", GetType(frmServer).Assembly).GetString("OCR1")}, b.Texts)
+        End Using
+        Assert.Equal("True", CStr(Registry.LocalMachine.OpenSubKey(ServerKey).GetValue("OCRVerNot")))
+        Assert.Equal({"FL0000000200001"}, CType(M("objDB"), DBOperation.clsSQLDBOperation).cmdDataTable("SELECT FILEID FROM FILEVERSION").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)).Trim))
+        f.Dispose()
+    End Sub
+
+    ' 9. Online help opens the help page of setup's shortcut. Mono starts a URL as a program looked up on PATH: a
+    ' program at that path on a PATH folder stands for the browser and notes that it was opened.
+    <Fact>
+    Public Sub OnlineHelpOpensTheHelpPage()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "dvsb-open-" & Guid.NewGuid.ToString("N"))
+        Dim page As String = dir & "/http://www.help-portal.example/redir/sb/OnlineHelp-SB.html"
+        IO.Directory.CreateDirectory(Path.GetDirectoryName(Path.GetFullPath(page)))
+        IO.File.WriteAllText(page, "#!/bin/sh" & vbLf & "touch """ & dir & "/opened""" & vbLf)
+        Diagnostics.Process.Start("chmod", "+x """ & Path.GetFullPath(page) & """").WaitForExit()
+        Dim path0 As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", dir & ":" & path0)
+        Try
+            Dim f As frmServer = Open()
+            C(Of HyperLinkEdit)(f, "lnkOnlineHelp").ShowBrowser()
+            For i As Integer = 1 To 100
+                If IO.File.Exists(Path.Combine(dir, "opened")) Then Exit For
+                Threading.Thread.Sleep(50)
+            Next
+            Assert.True(IO.File.Exists(Path.Combine(dir, "opened")))
+            f.Dispose()
+        Finally
+            Environment.SetEnvironmentVariable("PATH", path0)
+            IO.Directory.Delete(dir, True)
+        End Try
+    End Sub
 End Class
