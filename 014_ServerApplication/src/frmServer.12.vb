@@ -161,7 +161,8 @@ Partial Public Class frmServer
             End Select
 
             di = New System.IO.DirectoryInfo(path)
-            ary = di.GetDirectories()
+            ' By name, as Windows lists them: Full comes before the increments (Mono lists them in the disk's order).
+            ary = di.GetDirectories().OrderBy(Function(d) d.Name, StringComparer.Ordinal).ToArray()
 
             With di
                 For i = 0 To ary.Length - 1

@@ -362,4 +362,28 @@ Public Class OperationsTests
             IO.Directory.Delete(dir, True)
         End Try
     End Sub
+
+    ' 5. Restore: a set's increments (folders the scheduled backup writes in the set) are offered to restore up to one;
+    ' the restore itself stops at the safe point (README: it starts the services, and the started SQL service's
+    ' connection is rebuilt from the undecryptable DVSBSa).
+    <Fact>
+    Public Sub RestoreOffersTheChosenSetsIncrements()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "dvsb-backup-" & Guid.NewGuid.ToString("N"))
+        Dim stamp As String = Format(Date.Now, "dd-MMM-yyyy HH.mm")
+        IO.Directory.CreateDirectory(Path.Combine(dir, "Melranex backup 1", "Full"))
+        IO.Directory.CreateDirectory(Path.Combine(dir, "Melranex backup 1", "Increment backup " & stamp))
+        IO.Directory.CreateDirectory(Path.Combine(dir, "Melranex backup 2"))
+        Dim f As frmServer = Open()
+        C(Of TextEdit)(f, "txtRestoreLocation").Text = dir
+        Using b As New Boxes(Sub(d) FindAll(Of Button)(d).First(Function(x) x.Text.Replace("&", "") = "OK").PerformClick())
+            Click(f, "btnBrowseLocation")
+        End Using
+        Dim sets As ComboBoxEdit = C(Of ComboBoxEdit)(f, "cmbFullRestoreFile")
+        Assert.Equal({"1"}, sets.Properties.Items.Cast(Of Object).Select(Function(x) CStr(x)))
+        sets.SelectedIndex = 0
+        Assert.Equal({stamp}, C(Of ComboBoxEdit)(f, "cmbIncRestoreFile").Properties.Items.Cast(Of Object).Select(Function(x) CStr(x)))
+        Assert.True(C(Of Control)(f, "btnRestore").Enabled)
+        f.Dispose()
+        IO.Directory.Delete(dir, True)
+    End Sub
 End Class
