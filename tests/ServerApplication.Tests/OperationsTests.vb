@@ -363,9 +363,8 @@ Public Class OperationsTests
         End Try
     End Sub
 
-    ' 5. Restore: a set's increments (folders the scheduled backup writes in the set) are offered to restore up to one;
-    ' the restore itself stops at the safe point (README: it starts the services, and the started SQL service's
-    ' connection is rebuilt from the undecryptable DVSBSa).
+    ' 5. Restore: a set's increments (folders the scheduled backup writes in the set) are offered to restore up to one.
+    ' Restoring through one is not run here: its safe point stops and starts all the suite's services.
     <Fact>
     Public Sub RestoreOffersTheChosenSetsIncrements()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "dvsb-backup-" & Guid.NewGuid.ToString("N"))
