@@ -4,4 +4,5 @@
 Public Enum FileOpenMode
     ADD = 0
     EDIT = 1
+    COPY = 2
 End Enum

@@ -325,7 +325,7 @@ Partial Public Class frmAddProfile
                 Dim defVal As Object = gvAssgProp.GetRowCellValue(i, "DEFAULT VALUE")
                 Dim strVal As String = ""
                 If defVal IsNot Nothing AndAlso Not IsDBNull(defVal) Then
-                    strVal = If(TypeOf defVal Is Date, Format(CDate(defVal), "MM/dd/yyyy"), defVal.ToString.Trim)
+                    strVal = If(TypeOf defVal Is Date OrElse (CStr(gvAssgProp.GetRowCellValue(i, "DATA TYPE") & "").ToUpper(Cl_En) = "DATE" AndAlso IsDate(defVal)), Format(CDate(defVal), "MM/dd/yyyy"), defVal.ToString.Trim)
                 End If
                 Dim req As Object = gvAssgProp.GetRowCellValue(i, "REQUIRED FIELD")
                 current.Add(pid)
@@ -514,5 +514,48 @@ Partial Public Class frmAddProfile
                 MessageBox.Show(ex.ToString)
             End If
         End Try
+    End Sub
+End Class
+
+Partial Public Class frmAddProfile
+    ''' <summary>The New rule button opens its menu (independent, dependent).</summary>
+    Private Sub drpNewRule_Click(sender As Object, e As EventArgs) Handles drpNewRule.Click
+        drpNewRule.ShowDropDown()
+    End Sub
+
+    ''' <summary>A ticked or cleared Required box goes into the row at once.</summary>
+    Private Sub chkreqfield_CheckedChanged(sender As Object, e As EventArgs) Handles chkreqfield.CheckedChanged
+        gvAssgProp.PostEditor()
+    End Sub
+
+    ''' <summary>A default value is entered with its index's editor: a date for a Date index, a number for a Numeric one.</summary>
+    Private Sub gvAssgProp_CustomRowCellEdit(sender As Object, e As DevExpress.XtraGrid.Views.Grid.CustomRowCellEditEventArgs) Handles gvAssgProp.CustomRowCellEdit
+        If e.Column Is Nothing OrElse e.Column.FieldName <> "DEFAULT VALUE" OrElse e.RowHandle < 0 Then Exit Sub
+        Select Case CStr(gvAssgProp.GetRowCellValue(e.RowHandle, "DATA TYPE") & "").ToUpper(Cl_En)
+            Case "DATE"
+                If rpiDate Is Nothing Then rpiDate = New RepositoryItemDateEdit : gdAssgProp.RepositoryItems.Add(rpiDate)
+                e.RepositoryItem = rpiDate
+            Case "NUMERIC"
+                If rpiSpnNum Is Nothing Then rpiSpnNum = New RepositoryItemSpinEdit : gdAssgProp.RepositoryItems.Add(rpiSpnNum)
+                e.RepositoryItem = rpiSpnNum
+        End Select
+    End Sub
+
+    ''' <summary>A list (Static) index's default value is one of its values (PROPERTYVALUE).</summary>
+    Private Sub gvAssgProp_CustomRowCellEditForEditing(sender As Object, e As DevExpress.XtraGrid.Views.Grid.CustomRowCellEditEventArgs) Handles gvAssgProp.CustomRowCellEditForEditing
+        If e.Column Is Nothing OrElse e.Column.FieldName <> "DEFAULT VALUE" OrElse e.RowHandle < 0 Then Exit Sub
+        If CStr(gvAssgProp.GetRowCellValue(e.RowHandle, "DATA TYPE") & "").ToUpper(Cl_En) <> "STATIC" Then Exit Sub
+        If rpiCombo1 Is Nothing Then rpiCombo1 = New RepositoryItemComboBox : gdAssgProp.RepositoryItems.Add(rpiCombo1)
+        rpiCombo1.Items.Clear()
+        For Each r As DataRow In ParamTable("SELECT PROPERTYVALUE FROM PROPERTYVALUE WHERE PROPERTYID=@P0 ORDER BY PROPERTYVALUE", gvAssgProp.GetRowCellValue(e.RowHandle, "PROPERTYID")).Rows
+            rpiCombo1.Items.Add(r(0).ToString)
+        Next
+        e.RepositoryItem = rpiCombo1
+    End Sub
+
+    ''' <summary>A Date index's default value shows as its date.</summary>
+    Private Sub gvAssgProp_CustomColumnDisplayText(sender As Object, e As DevExpress.XtraGrid.Views.Base.CustomColumnDisplayTextEventArgs) Handles gvAssgProp.CustomColumnDisplayText
+        If e.Column.FieldName <> "DEFAULT VALUE" OrElse e.ListSourceRowIndex < 0 OrElse Not IsDate(e.Value) Then Exit Sub
+        If dtProp.Rows(e.ListSourceRowIndex)("DATA TYPE").ToString.ToUpper(Cl_En) = "DATE" Then e.DisplayText = CDate(e.Value).ToShortDateString
     End Sub
 End Class

@@ -345,6 +345,8 @@ Partial Public Class frmEmailCapture
                 ' Verify and Next are enabled only when a stored job is loaded.
                 btnVerify.Enabled = True
                 btnNext1.Enabled = True
+                ' A copy (the Email Capture tab's Copy) keeps the job's values and is saved as a new job.
+                If mode = FileOpenMode.COPY Then mode = FileOpenMode.ADD
             End If
 
         Catch ex As Exception

@@ -1577,3 +1577,10 @@ Partial Public Class frmServer
 #End Region
 
 End Class
+
+Partial Class frmServer
+    ''' <summary>Copy: the focused e-mail capture job opens in its dialog with its values, to be saved as a new job.</summary>
+    Private Sub btnCopyJob_Click(sender As Object, e As EventArgs) Handles btnCopyJob.Click
+        If gvEmailCapture.FocusedRowHandle >= 0 Then OpenEmailCapture(FileOpenMode.COPY, CInt(gvEmailCapture.GetFocusedRowCellValue("EMAILCAPTUREID")))
+    End Sub
+End Class
