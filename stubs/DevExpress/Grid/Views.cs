@@ -359,7 +359,7 @@ namespace DevExpress.XtraGrid.Views.Base
                 if (d.IsCurrentCellDirty) d.CommitEdit(DataGridViewDataErrorContexts.Commit);
                 if (EditorFor(e.RowIndex, col, true) is RepositoryItemCheckEdit ce)
                 {
-                    var ed = ce.CreateEditor(); ed.EditValue = d.Rows[e.RowIndex].Cells[e.ColumnIndex].Value; editor = ed;
+                    var ed = ce.CreateEditor(); ed.EditValue = d.Rows[e.RowIndex].Cells[e.ColumnIndex].Value; editor = ed; editRow = e.RowIndex; editCol = col;
                     try { ce.RaiseCheckedChanged(ed); } finally { editor = null; }
                 }
             };
