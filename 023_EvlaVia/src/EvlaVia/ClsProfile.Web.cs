@@ -183,5 +183,15 @@ namespace EvlaVia
             descriptionflag = open("FLDESC");
             notesflag = open("FLNOTE");
         }
+
+        /// <summary>The value a dynamic index (PROPERTYFLAG 3) takes for the signed-in user, as the REST service's
+        /// Evaluate_Dynamic_Index gives it (a counter answers "value♠new definition"); dtProp, the profile's indexes, is
+        /// not needed for it.</summary>
+        public string Evaluate_Dynamic_Index(string strDynamic_tags, string strdatatype, string propid, DataTable dtProp)
+        {
+            var app = clsAppSetting.ApplicationSetting;
+            var ld = new RESTMelranex.LoginDetails { UserName = app.UserName, UserId = app.UserID, EmailID = app.UserEmail };
+            return new RESTMelranex.Melranex().Evaluate_Dynamic_Index(strDynamic_tags, strdatatype, propid, ld);
+        }
     }
 }
