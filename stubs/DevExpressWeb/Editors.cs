@@ -87,6 +87,15 @@ namespace DevExpress.Web
             if (AutoPostBack && Page != null) writer.AddAttribute(HtmlTextWriterAttribute.Onchange, Page.ClientScript.GetPostBackEventReference(this, ""));
             base.AddAttributesToRender(writer);
         }
+        /// <summary>Clears the editors in container; recursive: also those in its child controls (else only its own).</summary>
+        public static void ClearEditorsInContainer(Control container, bool recursive)
+        {
+            foreach (Control c in container.Controls)
+            {
+                if (c is ASPxEdit e) e.Value = null;
+                if (recursive) ClearEditorsInContainer(c, true);
+            }
+        }
     }
 
     public class ASPxTextEdit : ASPxEdit

@@ -200,7 +200,7 @@ namespace EvlaVia
 
 
                             this.CurProfilePropertyValues = DS2[1];
-                            string[] PropMap = hfPropDS.Get("PropMap").Cast<Object>().Select(x => x.ToString()).ToArray();
+                            string[] PropMap = ((IEnumerable)hfPropDS.Get("PropMap")).Cast<Object>().Select(x => x.ToString()).ToArray();
                             if (PropMap.Count() > 0)
                             {
                                 string strProfileID1 = PropMap[0].Substring(0, 6);
@@ -248,7 +248,7 @@ namespace EvlaVia
                                 SetFileProfileProperties(objProf.GetProfilePropertiesGridValues(GrdProfileProps, (DataTable)ViewState["ProfileProperty"]));
                         }
                         ClsProfile objProf1 = new ClsProfile();
-                        string[] PropMap = hfPropDS.Get("PropMap").Cast<Object>().Select(x => x.ToString()).ToArray();
+                        string[] PropMap = ((IEnumerable)hfPropDS.Get("PropMap")).Cast<Object>().Select(x => x.ToString()).ToArray();
                         if (PropMap.Count() > 0)
                         {
                             string strProfileID = PropMap[0].Substring(0, 6);
@@ -435,7 +435,7 @@ namespace EvlaVia
                         dt.Dispose();
 
                         ClsProfile objProf1 = new ClsProfile();
-                        string[] PropMap = hfPropDS.Get("PropMap").Cast<Object>().Select(x => x.ToString()).ToArray();
+                        string[] PropMap = ((IEnumerable)hfPropDS.Get("PropMap")).Cast<Object>().Select(x => x.ToString()).ToArray();
                         if (PropMap.Count() > 0)
                         {
                             string strProfileID1 = PropMap[0].Substring(0, 6);
@@ -2782,7 +2782,7 @@ namespace EvlaVia
             dtMappedValue.Columns.Add("MAPPEDTO");
             dtMappedValue.Columns.Add("FORMAT");
             dtMappedValue.Columns.Add("LOCKED");
-            string[] PropMap = hfPropDS.Get("PropMap").Cast<Object>().Select(x => x.ToString()).ToArray();
+            string[] PropMap = ((IEnumerable)hfPropDS.Get("PropMap")).Cast<Object>().Select(x => x.ToString()).ToArray();
             if (PropMap.Count() > 0)
             {
                 Profilid = PropMap[0].Substring(0, 6);
