@@ -2873,7 +2873,8 @@ GO
 -- 023 EvlaVia (NewCabinet, NewFolder, the REST API) and 015: a new cabinet (FHEAD NULL) or folder
 -- under FHEAD, its ID in FOLDERID. Security: the template SEID when SEFLAG is 1, else a new template of the users/groups
 -- USERVALUE with the rights RIGHTVALUE (both comma-separated, twelve Y/N letters a user) and the administrators'
--- group with every right. Audit ATID, profile PFID, icon, notes, flag and document-id pattern as given.
+-- group with every right. Audit ATID, profile PFID, icon, notes, flag and document-id pattern as given; the folder's own
+-- profile PROFILEID with its index values PROPERTYIDS/PROPERTYVALS (lists ended by '♠') when given (NewFolder).
 CREATE PROCEDURE NEWFOLDER @OPERATION VARCHAR(20) = NULL, @FOLDER_STATUS VARCHAR(20) = NULL, @SRCFID VARCHAR(10) = NULL,
     @UID CHAR(6) = NULL, @FHEAD VARCHAR(10) = NULL, @FNAME NVARCHAR(255), @FDESC NVARCHAR(MAX) = NULL,
     @SECTIONID VARCHAR(10) = NULL, @SEID VARCHAR(10) = NULL, @SEFLAG BIT = 0, @RIGHTVALUE VARCHAR(MAX) = NULL,
@@ -2917,6 +2918,8 @@ BEGIN
         ISNULL(@MODIFIEDDATE, GETDATE()), @SECID, @ATID, @UID, @FLAGID, @SECTIONID, ISNULL(@ICONID, 1), @NOTES, @PFID, 0, @DOCID,
         'N', @PFID, ISNULL(@AUDITINHERIT, 1))
     IF @FHEAD IS NOT NULL UPDATE FOLDERSTRUCTURE SET HASCHILD = 1 WHERE FOLDERID = @FHEAD
+    IF ISNULL(@PROFILEID, '') <> ''
+        EXEC UPDATEFILEFOLDERPROPERTY @PROPERTYIDS, @PROPERTYVALS, @FOLDERID, @PROFILEID, @UID
 END
 GO
 -- 017 WebManager: the users logged in from the web client (LOGINFROM 2) with the computer, address and time of their

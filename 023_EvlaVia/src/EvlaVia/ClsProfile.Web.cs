@@ -157,15 +157,16 @@ namespace EvlaVia
             DataTable values = Query("SELECT ISNULL(V.PID, 0) AS PID, V.PROPERTYID, V.PROPERTYVALUE FROM PROPERTYVALUE V " +
                 "INNER JOIN PROFILEPROPERTIES PP ON PP.PROPERTYID = V.PROPERTYID WHERE PP.PROFILEID = @p0 ORDER BY V.PID", PROFILEID);
             DataTable map = Query("SELECT MAPID, PROFILEID, MAPPEDTO, FORMAT, LOCKED, FORMATNAME FROM PROFILEPROPMAPPING WHERE PROFILEID = @p0", PROFILEID);
+            map.TableName = "dtProfPropMap";
             return new[] { props, values, map };
         }
 
         /// <summary>As GetProfilePropertiesDBValues for the profile of file or folder FileFolderID, each index holding
-        /// the item's own value (FILEPROPERTIES).</summary>
+        /// the item's own value (FILEPROPERTIES, a folder's FOLDERPROPERTIES).</summary>
         public DataTable[] GetFileFolderProfilePropertiesDBValues(string FileFolderID)
         {
             DataTable[] dt = GetProfilePropertiesDBValues(GetFileFolderProfileID(FileFolderID));
-            DataTable own = Query("SELECT PROPERTYID, PROPERTYVALUE FROM FILEPROPERTIES WHERE FILEID = @p0", FileFolderID);
+            DataTable own = Query("SELECT PROPERTYID, PROPERTYVALUE FROM " + (FileFolderID.StartsWith("FD") ? "FOLDERPROPERTIES WHERE FOLDERID" : "FILEPROPERTIES WHERE FILEID") + " = @p0", FileFolderID);
             foreach (DataRow r in dt[0].Rows)
             {
                 DataRow[] v = own.Select("PROPERTYID = '" + r["PROPERTYID"].ToString().Replace("'", "''") + "'");
