@@ -42,7 +42,11 @@ namespace DevExpress.Web
         public TabControlEventArgs(TabPage tab) { Tab = tab; }
         public TabPage Tab { get; }
     }
-    public class TabPage { public string Name { get; set; } public string Text { get; set; } public bool Visible { get; set; } = true; public bool ClientVisible { get; set; } = true; public bool ClientEnabled { get; set; } = true; }
+    public class TabPage { public string Name { get; set; } public string Text { get; set; } public bool Visible { get; set; } = true; public bool ClientVisible { get; set; } = true; public bool ClientEnabled { get; set; } = true;
+        /// <summary>The page control the tab belongs to; a control on the tab is found from it (as in its naming container).</summary>
+        public ASPxPageControl Owner { get; internal set; }
+        public Control FindControl(string id) { return Owner?.FindControl(id); }
+    }
     public class GridViewEditFormTemplateContainer : Control, INamingContainer { public ASPxGridView Grid { get { return NamingContainer as ASPxGridView ?? Parent as ASPxGridView; } } }
     public class DataViewItemCommandEventArgs : EventArgs
     {

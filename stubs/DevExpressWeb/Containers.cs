@@ -86,6 +86,8 @@ namespace DevExpress.Web
         public TabPage FindByName(string name) { return this.FirstOrDefault(t => t.Name == name); }
         public TabPage Add(string text) { var t = new TabPage { Text = text }; Add(t); return t; }
         public TabPage Add(string text, string name) { var t = new TabPage { Text = text, Name = name }; Add(t); return t; }
+        internal ASPxPageControl Owner;
+        protected override void InsertItem(int index, TabPage item) { item.Owner = Owner; base.InsertItem(index, item); }
     }
     /// <summary>Page control: tabs whose pages are the child controls, the active one shown.</summary>
     public class ASPxPageControl : ASPxWebControl
@@ -95,6 +97,7 @@ namespace DevExpress.Web
         public TabPage ActiveTabPage { get { return ActiveTabIndex >= 0 && ActiveTabIndex < TabPages.Count ? TabPages[ActiveTabIndex] : null; } set { ActiveTabIndex = TabPages.IndexOf(value); } }
         public event EventHandler<TabControlEventArgs> ActiveTabChanged;
         internal void RaiseActiveTabChanged() { ActiveTabChanged?.Invoke(this, new TabControlEventArgs(ActiveTabPage)); }
+        public ASPxPageControl() { TabPages.Owner = this; }
     }
     public class ASPxTabControl : ASPxPageControl { public TabPageCollection Tabs { get { return TabPages; } } }
 
