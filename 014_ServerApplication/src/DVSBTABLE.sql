@@ -1737,3 +1737,6 @@ CREATE TABLE FOLDERTEMPLATEASSIGN (
     FILEFOLDERTEMPLATEID VARCHAR(10) NOT NULL
 )
 GO
+-- 023 EvlaVia: a document's extension (the property form's General tab reads it with the document's type).
+ALTER TABLE CONTAINER ADD DOCUMENTEXTENSION NVARCHAR(50) NULL
+GO

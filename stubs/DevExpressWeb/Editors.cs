@@ -309,6 +309,19 @@ namespace DevExpress.Web
         public event CallbackEventHandlerBase Callback;
         protected override void OnPreRender(EventArgs e) { base.OnPreRender(e); }
         internal void RaiseCallback(string parameter) { Callback?.Invoke(this, new CallbackEventArgsBase(parameter)); }
+        /// <summary>A value that is none of the items (text typed or set) shows as the selected entry, as in the editor's box.</summary>
+        protected override void RenderContents(HtmlTextWriter writer)
+        {
+            if (Value != null && Convert.ToString(Value) != "" && Items.FindByValue(Value) == null)
+            {
+                writer.AddAttribute(HtmlTextWriterAttribute.Value, Convert.ToString(Value));
+                writer.AddAttribute(HtmlTextWriterAttribute.Selected, "selected");
+                writer.RenderBeginTag(HtmlTextWriterTag.Option);
+                writer.WriteEncodedText(Convert.ToString(Value));
+                writer.RenderEndTag();
+            }
+            base.RenderContents(writer);
+        }
     }
 
     /// <summary>The selected items of a list.</summary>
