@@ -1,0 +1,128 @@
+using System.Collections.Generic;
+using System.Net;
+using System.Net.Http;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>The profile pages over HTTP (issue 23): a profile and its index values set on a document through
+    /// PropertyForm.aspx, a folder created with its index values through NewFolder.aspx, and the rules both check
+    /// (a required index left empty, a folder name taken in the same place).</summary>
+    [Collection("site")]
+    public class PagesProfilesTests
+    {
+        readonly SiteFixture site;
+        readonly HttpClient http;
+
+        public PagesProfilesTests(SiteFixture site)
+        {
+            this.site = site;
+            // a cabinet whose default profile "Invoice" has the indexes Number and Customer (required), and a document in it
+            if (Sql("SELECT COUNT(*) FROM PROFILE WHERE PROFILEID = 'PF0091'").ToString() == "0")
+                foreach (string sql in new[] {
+                    "INSERT INTO PROFILE (PROFILEID, PROFILENAME, PROFILEDESC) VALUES ('PF0091', 'Invoice', 'Invoices')",
+                    "INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE, PROPERTYDESC) VALUES ('PR0091', 'Number', 'Text', 'Invoice number')",
+                    "INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE, PROPERTYDESC) VALUES ('PR0092', 'Customer', 'Text', 'Customer')",
+                    "INSERT INTO PROFILEPROPERTIES (PROFILEID, PROPERTYID, ORDERNO, REQUIREDFIELD, SEQUENCE) VALUES ('PF0091', 'PR0091', 1, 0, 1)",
+                    "INSERT INTO PROFILEPROPERTIES (PROFILEID, PROPERTYID, ORDERNO, REQUIREDFIELD, SEQUENCE) VALUES ('PF0091', 'PR0092', 2, 1, 2)",
+                    "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG, PROFID) VALUES ('FD00000901', 'Ledgers', NULL, GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N', 'PF0091')",
+                    "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000901', 'bill.txt', 'Bill', 'FD00000901', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x62696C6C, 'N')" })
+                    Sql(sql);
+            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer() }) { Timeout = System.TimeSpan.FromMinutes(5) };
+            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
+            Post("Default.aspx", Get("Default.aspx"), new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
+        }
+
+        object Sql(string sql)
+        {
+            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
+            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
+            {
+                c.Open();
+                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
+            }
+        }
+
+        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
+        string Get(string page) { return http.GetStringAsync(site.Url + page).Result; }
+        string Post(string page, string html, Dictionary<string, string> values)
+        {
+            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
+            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
+            // the property form's view state is longer than Mono's FormUrlEncodedContent takes
+            var body = new StringContent(string.Join("&", System.Linq.Enumerable.Select(values, v => WebUtility.UrlEncode(v.Key) + "=" + WebUtility.UrlEncode(v.Value))),
+                System.Text.Encoding.UTF8, "application/x-www-form-urlencoded");
+            return WebUtility.HtmlDecode(http.PostAsync(site.Url + page, body).Result.Content.ReadAsStringAsync().Result);
+        }
+
+        /// <summary>The index grid's values as the page posts them: Number and Customer (rows 1 and 2).</summary>
+        static Dictionary<string, string> Indexes(string number, string customer, params string[] more)
+        {
+            var values = new Dictionary<string, string> { { "GrdProfileProps$ctl01$TxtPropValue", number }, { "GrdProfileProps$ctl02$TxtPropValue", customer }, { "ExternalProfile", "False" } };
+            for (int i = 0; i + 1 < more.Length; i += 2) values[more[i]] = more[i + 1];
+            return values;
+        }
+
+        /// <summary>The document's property form with the profile Invoice chosen on its Indexes tab, then saved ("Apply").</summary>
+        string SetDocumentIndexes(string number, string customer)
+        {
+            const string url = "PropertyForm.aspx?FID=FL00000901";
+            string form = Post(url, Get(url), new Dictionary<string, string> { { "__EVENTARGUMENT", "Indexes" } });
+            form = Post(url, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "Fill_ProfileProperty##PF0091" }, { "cmbProfile", "PF0091" } });
+            return Post(url, form, Indexes(number, customer, "__EVENTARGUMENT", "PerformSave##0##0##1##0", "cmbProfile", "PF0091", "txtName", "bill.txt", "txtDesc", "Bill"));
+        }
+
+        string NewFolder(string name, string customer)
+        {
+            const string url = "NewFolder.aspx?PID=FD00000901";
+            return Post(url, Get(url), Indexes("12", customer, "__EVENTARGUMENT", "PerformSave##1", "txtName", name, "txtDesc", name, "txtNotes", "", "rdType", "0", "cmbProfile", "PF0091"));
+        }
+
+        string CabinetListing()
+        {
+            return Post("Main.aspx", Get("Main.aspx"), new Dictionary<string, string> { { "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##" }, { "TreeMain", "FD00000901|0" } });
+        }
+
+        [Fact]
+        public void AProfileAndItsIndexesAreSetOnADocument()
+        {
+            SetDocumentIndexes("4711", "ACME");
+            Assert.Equal("PF0091", Sql("SELECT PROFID FROM CONTAINER WHERE FILEID = 'FL00000901'"));
+            Assert.Equal("ACME", Sql("SELECT PROPERTYVALUE FROM FILEPROPERTIES WHERE FILEID = 'FL00000901' AND PROPERTYID = 'PR0092'"));
+
+            // opened again, the Indexes tab shows the document's profile with its values
+            const string url = "PropertyForm.aspx?FID=FL00000901";
+            string indexes = Post(url, Get(url), new Dictionary<string, string> { { "__EVENTARGUMENT", "Indexes" } });
+            Assert.Matches("<option value=\"PF0091\" selected=\"selected\">\\s*Invoice", indexes);
+            Assert.Matches("TxtPropValue\"[^>]*>\\s*<option value=\"4711\" selected", indexes);
+            Assert.Matches("TxtPropValue\"[^>]*>\\s*<option value=\"ACME\" selected", indexes);
+        }
+
+        [Fact]
+        public void AFolderIsCreatedWithItsProfileAndIndexesAndListed()
+        {
+            Assert.Contains("update_folder();", NewFolder("Orders", "Globex"));
+            Assert.Matches(">Orders</", CabinetListing());
+            object id = Sql("SELECT FOLDERID FROM FOLDERSTRUCTURE WHERE FOLDERNAME = 'Orders' AND FOLDERHEADER = 'FD00000901'");
+            Assert.Equal("PF0091", Sql("SELECT PROFID FROM FOLDERSTRUCTURE WHERE FOLDERID = '" + id + "'"));
+            Assert.Equal("Globex", Sql("SELECT PROPERTYVALUE FROM FOLDERPROPERTIES WHERE FOLDERID = '" + id + "' AND PROPERTYID = 'PR0092'"));
+        }
+
+        [Fact]
+        public void ARequiredIndexLeftEmptyAndATakenFolderNameAreRefused()
+        {
+            // the document keeps its values when the required Customer is left empty
+            SetDocumentIndexes("1", "Initech");
+            Assert.Contains("Customer is required.", SetDocumentIndexes("2", ""));
+            Assert.Equal("Initech", Sql("SELECT PROPERTYVALUE FROM FILEPROPERTIES WHERE FILEID = 'FL00000901' AND PROPERTYID = 'PR0092'"));
+
+            // no folder without its required index, nor a second one of a name taken there (in any case)
+            Assert.Contains("Customer is required.", NewFolder("Receipts", ""));
+            Assert.Equal("0", Sql("SELECT COUNT(*) FROM FOLDERSTRUCTURE WHERE FOLDERNAME = 'Receipts'").ToString());
+            NewFolder("Archive", "Umbrella");
+            Assert.Contains("The folder archive already exists.", NewFolder("archive", "Umbrella"));
+            Assert.Equal("1", Sql("SELECT COUNT(*) FROM FOLDERSTRUCTURE WHERE UPPER(FOLDERNAME) = 'ARCHIVE' AND FOLDERHEADER = 'FD00000901'").ToString());
+        }
+    }
+}
