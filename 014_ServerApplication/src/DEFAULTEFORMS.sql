@@ -86,3 +86,7 @@ GO
 -- 023 (NewCabinet, clsAudit): the default audit template AT00000000 with the events 015's Server Manager gives it.
 INSERT INTO AUDITTEMPLATE (AUDITTEMPID, AUDITFLG) VALUES ('AT00000000', '00000010000110111101001000000')
 GO
+-- 023 (ProfileSearch): the profile the profile search last used, at first none ("PF-999", any profile).
+INSERT INTO USER_SETTINGS (USERID, TAGCODE, DEFAULTVALUE, CURRENTVALUE) VALUES
+('UR0000', 'Advance_Search_Profile_Value', 'PF-999', NULL), ('UR0001', 'Advance_Search_Profile_Value', 'PF-999', 'PF-999')
+GO

@@ -7,7 +7,8 @@ using Xunit;
 namespace EvlaVia.Tests
 {
     /// <summary>The profile pages over HTTP (issue 23): a profile and its index values set on a document through
-    /// PropertyForm.aspx, a folder created with its index values through NewFolder.aspx, and the rules both check
+    /// PropertyForm.aspx, a folder created with its index values through NewFolder.aspx, a document found by an index
+    /// value through ProfileSearch.aspx, and the rules the first two check
     /// (a required index left empty, a folder name taken in the same place).</summary>
     [Collection("site")]
     public class PagesProfilesTests
@@ -50,10 +51,11 @@ namespace EvlaVia.Tests
         {
             values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
             if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
+            if (!values.ContainsKey("__EVENTARGUMENT")) values["__EVENTARGUMENT"] = "";
             // the property form's view state is longer than Mono's FormUrlEncodedContent takes
             var body = new StringContent(string.Join("&", System.Linq.Enumerable.Select(values, v => WebUtility.UrlEncode(v.Key) + "=" + WebUtility.UrlEncode(v.Value))),
                 System.Text.Encoding.UTF8, "application/x-www-form-urlencoded");
-            return WebUtility.HtmlDecode(http.PostAsync(site.Url + page, body).Result.Content.ReadAsStringAsync().Result);
+            return http.PostAsync(site.Url + page, body).Result.Content.ReadAsStringAsync().Result;
         }
 
         /// <summary>The index grid's values as the page posts them: Number and Customer (rows 1 and 2).</summary>
@@ -108,6 +110,22 @@ namespace EvlaVia.Tests
             Assert.Equal("PF0091", Sql("SELECT PROFID FROM FOLDERSTRUCTURE WHERE FOLDERID = '" + id + "'"));
             Assert.Equal("Globex", Sql("SELECT PROPERTYVALUE FROM FOLDERPROPERTIES WHERE FOLDERID = '" + id + "' AND PROPERTYID = 'PR0092'"));
         }
+
+        [Fact]
+        public void ADocumentIsFoundByAnIndexValueThroughTheProfileSearch()
+        {
+            SetDocumentIndexes("880", "Hooli");
+            Get("Main.aspx");
+            string form = Get("ProfileSearch.aspx");
+            form = Post("ProfileSearch.aspx", form, new Dictionary<string, string> { { "__EVENTTARGET", "cmbProfile" }, { "cmbProfile", "PF0091" }, { "HDNFFID", Hidden(form, "HDNFFID") } });
+            Post("ProfileSearch.aspx", form, Indexes("", "Hooli", "cmbProfile", "PF0091", "btnsearch", "Search", "HDNFFID", Hidden(form, "HDNFFID")));
+            // the explorer lists the search's results
+            string results = Post("Main.aspx", Get("Main.aspx"), new Dictionary<string, string> { { "__EVENTARGUMENT", "LoadSearch" } });
+            Assert.Matches("<td[^>]*>bill.txt</td>", results);
+            Assert.DoesNotMatch("<td[^>]*>offer.txt</td>", results);
+        }
+
+        static string Hidden(string html, string id) { var m = Regex.Match(html, "id=\"" + id + "\" name=\"" + id + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
 
         [Fact]
         public void ARequiredIndexLeftEmptyAndATakenFolderNameAreRefused()

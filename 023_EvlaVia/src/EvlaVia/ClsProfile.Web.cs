@@ -108,10 +108,12 @@ namespace EvlaVia
             return string.Join("; ", parts);
         }
 
-        /// <summary>All profiles (PROFILEID, PROFILENAME, PROFILEDESC).</summary>
+        /// <summary>All profiles (PROFILEID, PROFILENAME, PROFILEDESC), each offered (ADD) when blnAll, none the default
+        /// (a new cabinet's list, as NewCabinet reads it).</summary>
         public DataTable Fill_Profile(bool blnAll)
         {
-            return Query("SELECT PROFILEID, PROFILENAME, ISNULL(PROFILEDESC, '') AS PROFILEDESC, ISLIVE FROM PROFILE ORDER BY PROFILENAME");
+            return Query("SELECT PROFILEID, PROFILENAME, ISNULL(PROFILEDESC, '') AS PROFILEDESC, ISLIVE, CAST(@p0 AS BIT) AS [ADD], " +
+                "CAST(0 AS BIT) AS DEFAULTPROFILE FROM PROFILE ORDER BY PROFILENAME", blnAll);
         }
 
         /// <summary>The profiles available for a file or folder, its own marked DEFAULTPROFILE (GETALL).</summary>
@@ -139,8 +141,9 @@ namespace EvlaVia
         }
 
         /// <summary>The indexes of profile PROFILEID (rows as BlankProfilePropertiesTable gives them, each with its
-        /// default value as the value), their pick-list values (PID, PROPERTYID, PROPERTYVALUE) and the profile's
-        /// mappings of file name, description and notes (PROFILEPROPMAPPING), in that order. ParentID and
+        /// default value as the value), their pick-list values (PID, PROPERTYID, PROPERTYVALUE), the lookups of an
+        /// external profile (EXT_PROFILE_DETAIL; null for another profile), a table no caller reads, and last the profile's
+        /// mappings of file name, description and notes (PROFILEPROPMAPPING, named dtProfPropMap), in that order. ParentID and
         /// blnFolder (the folder the item goes in) do not change the lists.</summary>
         public DataTable[] GetProfilePropertiesDBValues(string PROFILEID, string ParentID = "", bool blnFolder = false)
         {
@@ -158,7 +161,9 @@ namespace EvlaVia
                 "INNER JOIN PROFILEPROPERTIES PP ON PP.PROPERTYID = V.PROPERTYID WHERE PP.PROFILEID = @p0 ORDER BY V.PID", PROFILEID);
             DataTable map = Query("SELECT MAPID, PROFILEID, MAPPEDTO, FORMAT, LOCKED, FORMATNAME FROM PROFILEPROPMAPPING WHERE PROFILEID = @p0", PROFILEID);
             map.TableName = "dtProfPropMap";
-            return new[] { props, values, map };
+            DataTable external = rows.Rows.Count > 0 && Convert.ToBoolean(rows.Rows[0]["ISEXTERNAL"])
+                ? Query("SELECT ID, PROFILEID, PROPERTYIDS, DEPENDENTON, QUERY, LOOKUP, DSNNAME, INDEXRELATION FROM EXT_PROFILE_DETAIL WHERE PROFILEID = @p0", PROFILEID) : null;
+            return new[] { props, values, external, new DataTable(), map };
         }
 
         /// <summary>As GetProfilePropertiesDBValues for the profile of file or folder FileFolderID, each index holding

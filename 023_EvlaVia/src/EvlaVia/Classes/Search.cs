@@ -20,7 +20,8 @@ namespace EvlaVia.Classes
         public enum ECalledFrom { FromEvlaVia, FromProfileSearch }
         public ECalledFrom StrCalledFrom { get; set; }
 
-        /// <summary>Empty SAVESEARCH and SSPROFILE tables (the columns of SAVESEARCH and SAVESEARCHPROFILE).</summary>
+        /// <summary>Empty SAVESEARCH and SSPROFILE tables (the columns of SAVESEARCH and SAVESEARCHPROFILE, with the
+        /// profile's and index's names and the index's type).</summary>
         public DataSet CreateSaveSearch()
         {
             var ds = new DataSet();
@@ -30,6 +31,9 @@ namespace EvlaVia.Classes
                 new SqlDataAdapter("SELECT * FROM SAVESEARCHPROFILE WHERE 1 = 0", con).FillSchema(ds, SchemaType.Source, "SSPROFILE");
             }
             foreach (DataTable t in ds.Tables) { t.PrimaryKey = new DataColumn[0]; foreach (DataColumn c in t.Columns) { c.AllowDBNull = true; c.ReadOnly = false; } }
+            // the names the search pages give a profile condition with its ids (as their saved-search query joins them)
+            foreach (string name in new[] { "PROFILENAME", "PROPERTYNAME", "DATATYPE" })
+                if (!ds.Tables["SSPROFILE"].Columns.Contains(name)) ds.Tables["SSPROFILE"].Columns.Add(name);
             return ds;
         }
 
