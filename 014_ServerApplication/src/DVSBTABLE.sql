@@ -1740,3 +1740,14 @@ GO
 -- 023 EvlaVia: a document's extension (the property form's General tab reads it with the document's type).
 ALTER TABLE CONTAINER ADD DOCUMENTEXTENSION NVARCHAR(50) NULL
 GO
+-- The profiles a profile template (TEMPLATEMASTER TEMPTYPE PF, a folder's FOLDERSTRUCTURE.PROFILEID) offers, one of them
+-- the default (the web client's import and property pages, 014's capture rules, 015, 056).
+CREATE TABLE PROFILETEMPLATE (
+    PROFTEMPID VARCHAR(10) NOT NULL,
+    PROFILEID VARCHAR(6) NOT NULL,
+    DEFAULTPROFILE BIT NOT NULL DEFAULT 0
+)
+GO
+-- 023 EvlaVia: the hash of a document's content (NEWFILE's HASHCODEB), by which ImportFileEx finds a document already stored.
+ALTER TABLE CONTAINER ADD HASHCODEB VARBINARY(MAX) NULL
+GO

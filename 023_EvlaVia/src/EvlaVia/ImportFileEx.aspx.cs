@@ -2620,7 +2620,7 @@ namespace EvlaVia
         {
             try
             {
-                string uploadFolder = Path.GetFullPath(Server.MapPath(string.Format("{0}\\{1}", System.Web.HttpContext.Current.Request.ApplicationPath, "Upload"))).TrimEnd(Path.DirectorySeparatorChar) + Path.DirectorySeparatorChar;
+                string uploadFolder = Path.GetFullPath(Server.MapPath("~/Upload")).TrimEnd(Path.DirectorySeparatorChar) + Path.DirectorySeparatorChar;
                 string fullPath = Path.GetFullPath(filePath);
                 return fullPath.StartsWith(uploadFolder, StringComparison.OrdinalIgnoreCase);
             }
@@ -2916,7 +2916,7 @@ namespace EvlaVia
             try
             {
                 string millisecond = string.Format("{0}{1}", DateTime.Now.Millisecond, e.UploadedFile.FileName);//get milisecond to append to the file name
-                string fullPath = Server.MapPath(string.Format("{0}\\{1}\\{2}", System.Web.HttpContext.Current.Request.ApplicationPath, "Upload", millisecond));//upload file path
+                string fullPath = Server.MapPath("~/Upload/" + millisecond);//upload file path
                 e.UploadedFile.SaveAs(fullPath);//save the uploaded file to get file path.
 
                 UploadingUtils.RemoveFileWithDelay(millisecond, fullPath, 60);
