@@ -8,7 +8,8 @@ namespace EvlaVia.Tests
 {
     /// <summary>The profile pages over HTTP (issue 23): a profile and its index values set on a document through
     /// PropertyForm.aspx, a folder created with its index values through NewFolder.aspx, a document found by an index
-    /// value through ProfileSearch.aspx, and the rules the first two check
+    /// value through ProfileSearch.aspx, files imported with their indexes through ImportFileEx.aspx (one whose name the
+    /// folder holds going to unprocessedlist.aspx), and the rules the first two check
     /// (a required index left empty, a folder name taken in the same place).</summary>
     [Collection("site")]
     public class PagesProfilesTests
@@ -123,6 +124,30 @@ namespace EvlaVia.Tests
             string results = Post("Main.aspx", Get("Main.aspx"), new Dictionary<string, string> { { "__EVENTARGUMENT", "LoadSearch" } });
             Assert.Matches("<td[^>]*>bill.txt</td>", results);
             Assert.DoesNotMatch("<td[^>]*>offer.txt</td>", results);
+        }
+
+        [Fact]
+        public void FilesAreImportedWithTheirIndexesAndATakenNameGoesToTheUnprocessedList()
+        {
+            // two files dropped for the import page (FileUpload.ashx), one named as the document the cabinet holds
+            string dropped = Drop("receipt.txt", "paid in full") + "♠" + Drop("bill.txt", "a second bill");
+            const string url = "ImportFileEx.aspx?FDID=FD00000901";
+            string form = Post(url, Get(url), new Dictionary<string, string> { { "__EVENTARGUMENT", "AttachFiles##" + dropped } });
+            form = Post(url, form, Indexes("31", "Stark", "DDLProfiles", "PF0091", "btnApplytoAll", "Apply to all"));
+            Assert.Contains("OnCloseClick('true');", Post(url, form, Indexes("31", "Stark", "DDLProfiles", "PF0091", "__EVENTARGUMENT", "ValidateProfileProperties")));
+
+            object id = Sql("SELECT FILEID FROM CONTAINER WHERE FILENAME = 'receipt.txt' AND FOLDERID = 'FD00000901'");
+            Assert.Equal("Stark", Sql("SELECT PROPERTYVALUE FROM FILEPROPERTIES WHERE FILEID = '" + id + "' AND PROPERTYID = 'PR0092'"));
+            Assert.Equal("1", Sql("SELECT COUNT(*) FROM CONTAINER WHERE FILENAME = 'bill.txt'").ToString());
+            Assert.Matches("data-field=\"NAME\">bill.txt<", Get("unprocessedlist.aspx?DEST=FD00000901&OPERATION=UPLOAD"));
+        }
+
+        /// <summary>A file as the explorer's drag-and-drop hands it on: "name|kept path|id".</summary>
+        string Drop(string name, string text)
+        {
+            var content = new MultipartFormDataContent();
+            content.Add(new ByteArrayContent(System.Text.Encoding.UTF8.GetBytes(text)), "file", name);
+            return http.PostAsync(site.Url + "FileUpload.ashx", content).Result.Content.ReadAsStringAsync().Result.Trim();
         }
 
         static string Hidden(string html, string id) { var m = Regex.Match(html, "id=\"" + id + "\" name=\"" + id + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
