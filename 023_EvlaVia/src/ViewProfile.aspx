@@ -15,14 +15,14 @@
   <table id="tbgeneral" runat="server">
     <tr><td><img id="imgFile" runat="server" alt="" src="images/blank.png" /> <dx:ASPxLabel ID="lblfilename" runat="server" /> <img id="imgfav" runat="server" alt="" src="images/blank.png" /></td></tr>
     <tr><td><dx:ASPxLabel ID="lblFID" runat="server" /> <dx:ASPxImage ID="imgFlag" runat="server" /> <dx:ASPxLabel ID="lblFlagName" runat="server" /></td></tr>
-    <tr id="trVer" runat="server"><td><dx:ASPxLabel ID="lblVernotes" runat="server" /></td></tr>
-    <tr id="trModify" runat="server"><td><dx:ASPxLabel ID="lblModifiedby" runat="server" /></td></tr>
-    <tr id="trCheckout" runat="server"><td><img id="imgchkout" runat="server" alt="" src="images/blank.png" /> <dx:ASPxLabel ID="lblCheckoutBy" runat="server" /></td></tr>
+    <tr id="trVer" runat="server"><td><dx:ASPxLabel ID="lblVernotes" runat="server" EncodeHtml="false" /></td></tr>
+    <tr id="trModify" runat="server"><td><dx:ASPxLabel ID="lblModifiedby" runat="server" EncodeHtml="false" /></td></tr>
+    <tr id="trCheckout" runat="server"><td><img id="imgchkout" runat="server" alt="" src="images/blank.png" /> <dx:ASPxLabel ID="lblCheckoutBy" runat="server" EncodeHtml="false" /></td></tr>
     <tr id="trsep1" runat="server"><td></td></tr>
     <tr id="trsep2" runat="server"><td></td></tr>
-    <tr id="trWF" runat="server"><td><img id="imgwf" runat="server" alt="" src="images/blank.png" /> <dx:ASPxLabel ID="lblWfname" runat="server" /> <dx:ASPxLabel ID="lblStep" runat="server" /></td></tr>
-    <tr id="trSign" runat="server"><td><dx:ASPxLabel ID="lblsign" runat="server" /></td></tr>
-    <tr id="trRtn" runat="server"><td><dx:ASPxLabel ID="lblrtn" runat="server" /></td></tr>
+    <tr id="trWF" runat="server"><td><img id="imgwf" runat="server" alt="" src="images/blank.png" /> <dx:ASPxLabel ID="lblWfname" runat="server" EncodeHtml="false" /> <dx:ASPxLabel ID="lblStep" runat="server" EncodeHtml="false" /></td></tr>
+    <tr id="trSign" runat="server"><td><dx:ASPxLabel ID="lblsign" runat="server" EncodeHtml="false" /></td></tr>
+    <tr id="trRtn" runat="server"><td><dx:ASPxLabel ID="lblrtn" runat="server" EncodeHtml="false" /></td></tr>
     <tr id="trlast" runat="server"><td></td></tr>
   </table>
   <dx:ASPxLabel ID="lblProfile1" runat="server" Text="Profile" />
