@@ -1751,3 +1751,24 @@ GO
 -- 023 EvlaVia: the hash of a document's content (NEWFILE's HASHCODEB), by which ImportFileEx finds a document already stored.
 ALTER TABLE CONTAINER ADD HASHCODEB VARBINARY(MAX) NULL
 GO
+-- 023 EvlaVia (the property form's Security tab): the owner a folder gives the items made in it (its ownership override).
+CREATE TABLE FILEFOLDEROWNER (
+    FOLDERID VARCHAR(10) NOT NULL,
+    OWNERID CHAR(6) NOT NULL
+)
+GO
+-- 023 EvlaVia (the property form's Alerts tab, ClsAlert): a user's e-mail alert on a file or folder: the events it
+-- sends (ALERTFLG, one digit an event) and the address; its name and frequency are its EMAILALERTFREQUENCY row.
+CREATE TABLE EMAILALERTSETTINGS (
+    EMAILALERTID VARCHAR(10) NOT NULL,
+    USERID CHAR(6) NOT NULL,
+    FILEFOLDERID VARCHAR(10) NOT NULL,
+    ALERTFLG VARCHAR(50) NULL,
+    USEREMAIL NVARCHAR(MAX) NULL
+)
+GO
+-- 023 EvlaVia (the property form's Sections tab, ClsSection.FillSection): a section's description and colour number.
+ALTER TABLE SECTION ADD SECDESCRIPTION NVARCHAR(MAX) NULL
+GO
+ALTER TABLE SECTION ADD SECCOLOR INT NULL
+GO
