@@ -312,6 +312,7 @@ namespace DevExpress.Web
         /// <summary>A value that is none of the items (text typed or set) shows as the selected entry, as in the editor's box.</summary>
         protected override void RenderContents(HtmlTextWriter writer)
         {
+            if (DropDownStyle == DropDownStyle.DropDown) return;
             if (Value != null && Convert.ToString(Value) != "" && Items.FindByValue(Value) == null)
             {
                 writer.AddAttribute(HtmlTextWriterAttribute.Value, Convert.ToString(Value));
@@ -321,6 +322,33 @@ namespace DevExpress.Web
                 writer.RenderEndTag();
             }
             base.RenderContents(writer);
+        }
+        /// <summary>An editable combo (DropDownStyle.DropDown) is a text box offering its items (a datalist); the text
+        /// typed or picked is its value.</summary>
+        protected override HtmlTextWriterTag TagKey { get { return DropDownStyle == DropDownStyle.DropDown ? HtmlTextWriterTag.Input : base.TagKey; } }
+        protected override void AddAttributesToRender(HtmlTextWriter writer)
+        {
+            if (DropDownStyle == DropDownStyle.DropDown)
+            {
+                writer.AddAttribute(HtmlTextWriterAttribute.Type, "text");
+                writer.AddAttribute(HtmlTextWriterAttribute.Value, Text);
+                writer.AddAttribute("list", ClientID + "_list");
+            }
+            base.AddAttributesToRender(writer);
+        }
+        protected override void Render(HtmlTextWriter writer)
+        {
+            base.Render(writer);
+            if (DropDownStyle != DropDownStyle.DropDown) return;
+            writer.AddAttribute(HtmlTextWriterAttribute.Id, ClientID + "_list");
+            writer.RenderBeginTag("datalist");
+            foreach (var i in Items)
+            {
+                writer.AddAttribute(HtmlTextWriterAttribute.Value, i.Text ?? "");
+                writer.RenderBeginTag(HtmlTextWriterTag.Option);
+                writer.RenderEndTag();
+            }
+            writer.RenderEndTag();
         }
     }
 
