@@ -12,7 +12,24 @@
   <dx:ASPxLabel ID="lblProfile" runat="server" />
   <dx:ASPxComboBox ID="DDLProfiles" runat="server" OnSelectedIndexChanged="DDLProfiles_SelectedIndexChanged" />
   <dx:ASPxRoundPanel ID="RndpnlGrid" runat="server" />
-  <asp:GridView ID="GrdProfileProps" runat="server" OnRowDataBound="GrdProfileProps_RowDataBound" />
+        <asp:GridView ID="GrdProfileProps" runat="server" AutoGenerateColumns="false" ShowHeader="false" OnRowDataBound="GrdProfileProps_RowDataBound">
+          <Columns>
+            <asp:BoundField DataField="PROPERTYNAME" />
+            <asp:TemplateField><ItemTemplate>
+              <dx:ASPxComboBox ID="TxtPropValue" runat="server" Visible="false" />
+              <dx:ASPxDateEdit ID="DtPropValue" runat="server" Visible="false" />
+              <dx:ASPxComboBox ID="CmbPropValue" runat="server" Visible="false" />
+              <dx:ASPxTextBox ID="txtMask_PropVal" runat="server" Visible="false" />
+              <dx:ASPxSpinEdit ID="SpnPropValue" runat="server" Visible="false" />
+            </ItemTemplate></asp:TemplateField>
+            <asp:TemplateField><ItemTemplate>
+              <asp:ImageButton ID="BtnAddProfileProperty" runat="server" ImageUrl="~/images/blank.png" AlternateText="+" OnClick="BtnAddProfileProperty_Click" />
+              <asp:ImageButton ID="BtnRemoveProfileProperty" runat="server" ImageUrl="~/images/blank.png" AlternateText="-" Visible="false" OnClick="BtnRemoveProfileProperty_Click" />
+              <asp:ImageButton ID="btnUniqueVal" runat="server" ImageUrl="~/images/blank.png" AlternateText="unique" />
+              <asp:ImageButton ID="BtnRequiredProfileProperty" runat="server" ImageUrl="~/images/blank.png" AlternateText="required" />
+            </ItemTemplate></asp:TemplateField>
+          </Columns>
+        </asp:GridView>
   <dx:ASPxLabel ID="lblSection" runat="server" />
   <dx:ASPxComboBox ID="DDLSection" runat="server" />
   <dx:ASPxLabel ID="lblDescription" runat="server" />
