@@ -91,3 +91,7 @@ GO
 INSERT INTO GROUPMASTER (GROUPID, GROUPNAME) VALUES ('GR0000', 'Everyone')
 
 GO
+-- 023 (ProfileSearch): the profile the profile search last used, at first none ("PF-999", any profile).
+INSERT INTO USER_SETTINGS (USERID, TAGCODE, DEFAULTVALUE, CURRENTVALUE) VALUES
+('UR0000', 'Advance_Search_Profile_Value', 'PF-999', NULL), ('UR0001', 'Advance_Search_Profile_Value', 'PF-999', 'PF-999')
+GO

@@ -87,6 +87,15 @@ namespace DevExpress.Web
             if (AutoPostBack && Page != null) writer.AddAttribute(HtmlTextWriterAttribute.Onchange, Page.ClientScript.GetPostBackEventReference(this, ""));
             base.AddAttributesToRender(writer);
         }
+        /// <summary>Clears the editors in container; recursive: also those in its child controls (else only its own).</summary>
+        public static void ClearEditorsInContainer(Control container, bool recursive)
+        {
+            foreach (Control c in container.Controls)
+            {
+                if (c is ASPxEdit e) e.Value = null;
+                if (recursive) ClearEditorsInContainer(c, true);
+            }
+        }
     }
 
     public class ASPxTextEdit : ASPxEdit
@@ -300,6 +309,47 @@ namespace DevExpress.Web
         public event CallbackEventHandlerBase Callback;
         protected override void OnPreRender(EventArgs e) { base.OnPreRender(e); }
         internal void RaiseCallback(string parameter) { Callback?.Invoke(this, new CallbackEventArgsBase(parameter)); }
+        /// <summary>A value that is none of the items (text typed or set) shows as the selected entry, as in the editor's box.</summary>
+        protected override void RenderContents(HtmlTextWriter writer)
+        {
+            if (DropDownStyle == DropDownStyle.DropDown) return;
+            if (Value != null && Convert.ToString(Value) != "" && Items.FindByValue(Value) == null)
+            {
+                writer.AddAttribute(HtmlTextWriterAttribute.Value, Convert.ToString(Value));
+                writer.AddAttribute(HtmlTextWriterAttribute.Selected, "selected");
+                writer.RenderBeginTag(HtmlTextWriterTag.Option);
+                writer.WriteEncodedText(Convert.ToString(Value));
+                writer.RenderEndTag();
+            }
+            base.RenderContents(writer);
+        }
+        /// <summary>An editable combo (DropDownStyle.DropDown) is a text box offering its items (a datalist); the text
+        /// typed or picked is its value.</summary>
+        protected override HtmlTextWriterTag TagKey { get { return DropDownStyle == DropDownStyle.DropDown ? HtmlTextWriterTag.Input : base.TagKey; } }
+        protected override void AddAttributesToRender(HtmlTextWriter writer)
+        {
+            if (DropDownStyle == DropDownStyle.DropDown)
+            {
+                writer.AddAttribute(HtmlTextWriterAttribute.Type, "text");
+                writer.AddAttribute(HtmlTextWriterAttribute.Value, Text);
+                writer.AddAttribute("list", ClientID + "_list");
+            }
+            base.AddAttributesToRender(writer);
+        }
+        protected override void Render(HtmlTextWriter writer)
+        {
+            base.Render(writer);
+            if (DropDownStyle != DropDownStyle.DropDown) return;
+            writer.AddAttribute(HtmlTextWriterAttribute.Id, ClientID + "_list");
+            writer.RenderBeginTag("datalist");
+            foreach (var i in Items)
+            {
+                writer.AddAttribute(HtmlTextWriterAttribute.Value, i.Text ?? "");
+                writer.RenderBeginTag(HtmlTextWriterTag.Option);
+                writer.RenderEndTag();
+            }
+            writer.RenderEndTag();
+        }
     }
 
     /// <summary>The selected items of a list.</summary>
