@@ -70,5 +70,5 @@ namespace DevExpress.Web.Data
     public class ASPxDataUpdatingEventArgs : System.ComponentModel.CancelEventArgs { public OrderedDictionary Keys { get; } = new OrderedDictionary(); public OrderedDictionary OldValues { get; } = new OrderedDictionary(); public OrderedDictionary NewValues { get; } = new OrderedDictionary(); }
     public class ASPxDataDeletingEventArgs : System.ComponentModel.CancelEventArgs { public OrderedDictionary Keys { get; } = new OrderedDictionary(); public OrderedDictionary Values { get; } = new OrderedDictionary(); }
     public class ASPxDataDeletedEventArgs : EventArgs { public int AffectedRecords { get; set; } public Exception Exception { get; set; } public bool ExceptionHandled { get; set; } }
-    public class ASPxDataValidationEventArgs : EventArgs { public OrderedDictionary Keys { get; } = new OrderedDictionary(); public OrderedDictionary NewValues { get; } = new OrderedDictionary(); public string RowError { get; set; } public bool IsNewRow { get; set; } }
+    public partial class ASPxDataValidationEventArgs : EventArgs { public OrderedDictionary Keys { get; } = new OrderedDictionary(); public OrderedDictionary NewValues { get; } = new OrderedDictionary(); public string RowError { get; set; } public bool IsNewRow { get; set; } }
 }

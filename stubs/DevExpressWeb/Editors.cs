@@ -22,7 +22,7 @@ namespace DevExpress.Web
     public enum CheckState { Checked, Unchecked, Indeterminate }
 
     public class RequiredFieldSettings { public bool IsRequired { get; set; } public string ErrorText { get; set; } }
-    public class ValidationSettings
+    public partial class ValidationSettings
     {
         public RequiredFieldSettings RequiredField { get; } = new RequiredFieldSettings();
         public string ValidationGroup { get; set; }

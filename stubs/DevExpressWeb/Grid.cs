@@ -183,7 +183,7 @@ namespace DevExpress.Web
         public int ScrollToVisibleIndexOnClient { get; set; } = -1;
     }
 
-    public class ASPxGridView : ASPxGridBase, IPostBackEventHandler
+    public partial class ASPxGridView : ASPxGridBase, IPostBackEventHandler
     {
         readonly List<object> rows = new List<object>();
         readonly Dictionary<string, GridViewDataItemTemplateContainer> cells = new Dictionary<string, GridViewDataItemTemplateContainer>();
@@ -354,11 +354,12 @@ namespace DevExpress.Web
         }
 
         /// <summary>A post-back to the grid: "SELECT|i" selects (and focuses) a row, "CUSTOMBUTTON|id|i" a custom
-        /// button, anything else is the custom callback's parameter.</summary>
+        /// button, "INSERTROW|values" a new row (GridEditing.cs), anything else is the custom callback's parameter.</summary>
         public void RaisePostBackEvent(string eventArgument)
         {
             string[] p = (eventArgument ?? "").Split('|');
             if (p[0] == "SELECT" && p.Length > 1) { int i = int.Parse(p[1]); if (SettingsBehavior.AllowSelectSingleRowOnly) Selection.UnselectAll(); Selection.SelectRow(i); FocusedRowIndex = i; }
+            else if (p[0] == "INSERTROW" && p.Length > 1) InsertRow(eventArgument.Substring(10));
             else if (p[0] == "CUSTOMBUTTON" && p.Length > 2) CustomButtonCallback?.Invoke(this, new ASPxGridViewCustomButtonCallbackEventArgs { ButtonID = p[1], VisibleIndex = int.Parse(p[2]) });
             else CustomCallback?.Invoke(this, new ASPxGridViewCustomCallbackEventArgs(eventArgument));
         }

@@ -35,6 +35,8 @@ Namespace MelranexRequestLink
         Public Property REQUIRESENDER As Boolean Implements IRequestLink.REQUIRESENDER
         Public Property SUBJECT As String Implements IRequestLink.SUBJECT
         Public Property TOKENID As String Implements IRequestLink.TOKENID
+        ' The request link asks the sender for a code sent by e-mail (requestlink); nothing stores it yet.
+        Public Property TWOFA_ENABLE As Boolean
         ''' <summary>
         ''' No resources are held. Dispose only sets the flag, and calling it again does nothing.
         ''' </summary>

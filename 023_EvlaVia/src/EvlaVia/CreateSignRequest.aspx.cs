@@ -670,11 +670,11 @@ namespace EvlaVia
                     recip.RecipientName = dtrecp.Rows[i]["RecptName"].ToString().Trim();
                     if (i == 0)
                     {
-                        recip.Status = "1";
+                        recip.status = "1";
                     }
                     else
                     {
-                        recip.Status = "0";
+                        recip.status = "0";
                     }
                     recip.TokenID = objMaster.TokenID;
                     recip.SubTokenID = objDB.cmdExecuteScalar("SELECT DBO.SHARE_GETTOKENID()", false).ToString();

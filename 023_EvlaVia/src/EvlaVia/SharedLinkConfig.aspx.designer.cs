@@ -15,5 +15,6 @@ namespace EvlaVia
         protected global::DevExpress.Web.ASPxHiddenField hdnPwd;
         protected global::DevExpress.Web.ASPxButton btnShare;
         protected global::DevExpress.Web.ASPxHyperLink hlReset;
+        protected global::DevExpress.Web.ASPxTextBox dynamic;
     }
 }

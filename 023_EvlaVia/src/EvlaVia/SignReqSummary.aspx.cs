@@ -86,19 +86,19 @@ namespace EvlaVia
 
                         lblcreated_date.Text = objSignReqMaster.CreatedDate.ToString();
 
-                        if (objSignReqMaster.STATUS == "0")
+                        if (objSignReqMaster.Master_Status == "0")
                         {
                             lblStatus.Text = "Not Started";
                         }
-                        else if (objSignReqMaster.STATUS == "1")
+                        else if (objSignReqMaster.Master_Status == "1")
                         {
                             lblStatus.Text = "In Process";
                         }
-                        else if (objSignReqMaster.STATUS == "2")
+                        else if (objSignReqMaster.Master_Status == "2")
                         {
                             lblStatus.Text = "Completed";
                         }
-                        else if (objSignReqMaster.STATUS == "3")
+                        else if (objSignReqMaster.Master_Status == "3")
                         {
                             lblStatus.Text = "Cancelled";
                         }

@@ -44,7 +44,7 @@ namespace EvlaVia
                 {
                     TokenID = string.IsNullOrEmpty(Request["TOKENID"]) ? "" : Request["TOKENID"].ToString().Trim();
                     OpMode = Request["MODE"].ToString().Trim();
-                    AttachNotifyUser.UserID = exDMS.clsAppSetting.ApplicationSetting.UserID;
+                    AttachNotifyUser.UserID = clsAppSetting.ApplicationSetting.UserID;
                     AttachNotifyUser.AllowDelete = true;
                     AttachNotifyUser.ShowLinkButton = true;
                     AttachNotifyUser.UserControlMode = UCAttachment.BrowseMode.Users;
@@ -73,8 +73,8 @@ namespace EvlaVia
                         txtSubject.Text = string.Format(Resources.Resource.ReqPage_Subject, Path.GetFileName(ffid.Split('>')[1]));
 
                         ViewState["dtUser"] = null;
-                        string UserName = (string)objDB.cmdExecuteScalar("SELECT FULLNAME FROM USERMASTER WHERE USERID='" + exDMS.clsAppSetting.ApplicationSetting.UserID.Replace("'", "''") + "'", false);
-                        AddUsers(exDMS.clsAppSetting.ApplicationSetting.UserID, UserName);
+                        string UserName = (string)objDB.cmdExecuteScalar("SELECT FULLNAME FROM USERMASTER WHERE USERID='" + clsAppSetting.ApplicationSetting.UserID.Replace("'", "''") + "'", false);
+                        AddUsers(clsAppSetting.ApplicationSetting.UserID, UserName);
                         AttachNotifyUser.AssignDatasource = (DataTable)ViewState["dtUser"];
                         var ListUser = AttachNotifyUser.GetItemList;
                         var item = AttachNotifyUser.ShowWorkflowUser;
@@ -87,7 +87,7 @@ namespace EvlaVia
                     {
                         ReopenRequestLink(OpMode);
                     }
-                    DataTable dt = objDB.cmdDataTable("SELECT * FROM (SELECT  EMAILID,ENAME,USERID,ROW_NUMBER() OVER (PARTITION BY EMAILID ORDER BY EMAILID) as RN FROM EMAILCOLLECTION WHERE USERID='" + exDMS.clsAppSetting.ApplicationSetting.UserID.Replace("'", "''") + "' OR VISIBILITY =0) AS E WHERE E.RN=1");
+                    DataTable dt = objDB.cmdDataTable("SELECT * FROM (SELECT  EMAILID,ENAME,USERID,ROW_NUMBER() OVER (PARTITION BY EMAILID ORDER BY EMAILID) as RN FROM EMAILCOLLECTION WHERE USERID='" + clsAppSetting.ApplicationSetting.UserID.Replace("'", "''") + "' OR VISIBILITY =0) AS E WHERE E.RN=1");
                     tknEmail.TextField = "ENAME";
                     tknEmail.ValueField = "EMAILID";
                     tknEmail.DataSource = dt;
@@ -184,7 +184,7 @@ namespace EvlaVia
                 ((JalraVex.MelranexRequestLink.RequestLink)Session["OBJRL"]).SUBJECT = txtSubject.Text.Trim();
                 ((JalraVex.MelranexRequestLink.RequestLink)Session["OBJRL"]).MESSAGE = txtMessage.Text.Trim();
                 ((JalraVex.MelranexRequestLink.RequestLink)Session["OBJRL"]).EMAILEDTO = tknEmail.Value.ToString();
-                ((JalraVex.MelranexRequestLink.RequestLink)Session["OBJRL"]).CREATEDBY = exDMS.clsAppSetting.ApplicationSetting.UserID;
+                ((JalraVex.MelranexRequestLink.RequestLink)Session["OBJRL"]).CREATEDBY = clsAppSetting.ApplicationSetting.UserID;
                 ((JalraVex.MelranexRequestLink.RequestLink)Session["OBJRL"]).REQUIREFILESIZE = chkMaxFileSize.Checked;
                 if (chkMaxFileSize.Checked)
                 {
@@ -226,13 +226,13 @@ namespace EvlaVia
                 switch (Request["MODE"].ToString())
                 {
                     case "N":
-                        isvalid = ((JalraVex.MelranexRequestLink.RequestLink)Session["OBJRL"]).SaveRequestLink(JalraVex.RequestSaveMode.New, ref ObjSource);
+                        isvalid = ((JalraVex.MelranexRequestLink.RequestLink)Session["OBJRL"]).SaveRequestLink(JalraVex.RequestSaveMode.Insert, ref ObjSource);
                         break;
                     case "E":
-                        isvalid = ((JalraVex.MelranexRequestLink.RequestLink)Session["OBJRL"]).SaveRequestLink(JalraVex.RequestSaveMode.Edit, ref ObjSource);
+                        isvalid = ((JalraVex.MelranexRequestLink.RequestLink)Session["OBJRL"]).SaveRequestLink(JalraVex.RequestSaveMode.Update, ref ObjSource);
                         break;
                     case "R":
-                        isvalid = ((JalraVex.MelranexRequestLink.RequestLink)Session["OBJRL"]).SaveRequestLink(JalraVex.RequestSaveMode.RenewLink, ref ObjSource);
+                        isvalid = ((JalraVex.MelranexRequestLink.RequestLink)Session["OBJRL"]).SaveRequestLink(JalraVex.RequestSaveMode.Resend, ref ObjSource);
                         break;
                 }
                 if (isvalid)

@@ -502,7 +502,7 @@ namespace EvlaVia
                 GrdAttachments.DataBind();
                 GrdAttachments.Selection.UnselectAll();
 
-                ((GridViewDataColumn)GrdAttachments.Columns["ICON"]).DataItemTemplate = new RequestIconTemplate();
+                ((GridViewDataColumn)GrdAttachments.Columns["ICON"]).DataItemTemplate = new ShareIconTemplate();
             }
             catch (Exception ex)
             {

@@ -1,0 +1,59 @@
+// Stand-in for DevExpress.Web's grid row editing (added for the web client's signature-request page): a new row
+// posted back to the grid as "INSERTROW|field=value&field=value" (URL-encoded) is validated (RowValidating: its
+// Errors or RowError refuse it) and then handed to RowInserting; RowUpdating, RowDeleting and
+// CellEditorInitialize are there for markup that wires them. Upload validation's file count and size texts.
+using System;
+using System.Collections.Generic;
+using System.Web;
+
+namespace DevExpress.Web
+{
+    public delegate void ASPxDataInsertingEventHandler(object sender, ASPxDataInsertingEventArgs e);
+    public delegate void ASPxDataUpdatingEventHandler(object sender, ASPxDataUpdatingEventArgs e);
+    public delegate void ASPxDataDeletingEventHandler(object sender, ASPxDataDeletingEventArgs e);
+    public delegate void ASPxDataValidationEventHandler(object sender, ASPxDataValidationEventArgs e);
+    public delegate void ASPxGridViewEditorEventHandler(object sender, ASPxGridViewEditorEventArgs e);
+
+    public partial class ASPxDataValidationEventArgs
+    {
+        public Dictionary<GridViewColumn, string> Errors { get; } = new Dictionary<GridViewColumn, string>();
+        public bool HasErrors { get { return Errors.Count > 0 || !string.IsNullOrEmpty(RowError); } }
+    }
+
+    public partial class ValidationSettings
+    {
+        public int MaxFileCount { get; set; }
+        public string MaxFileSizeErrorText { get; set; }
+    }
+
+    public partial class ASPxGridView
+    {
+        public event ASPxDataInsertingEventHandler RowInserting;
+        public event ASPxDataUpdatingEventHandler RowUpdating;
+        public event ASPxDataDeletingEventHandler RowDeleting;
+        public event ASPxDataValidationEventHandler RowValidating;
+        public event ASPxGridViewEditorEventHandler CellEditorInitialize;
+
+        /// <summary>The errors of the last refused new row ("column: text" lines), shown above the grid.</summary>
+        public string EditErrors { get; private set; }
+
+        void InsertRow(string encodedValues)
+        {
+            var values = HttpUtility.ParseQueryString(encodedValues ?? "");
+            var check = new ASPxDataValidationEventArgs { IsNewRow = true };
+            foreach (string key in values.AllKeys) if (key != null) check.NewValues[key] = values[key];
+            RowValidating?.Invoke(this, check);
+            if (check.HasErrors)
+            {
+                var lines = new List<string>();
+                foreach (var kv in check.Errors) lines.Add((kv.Key.Caption ?? kv.Key.Name) + ": " + kv.Value);
+                if (!string.IsNullOrEmpty(check.RowError)) lines.Add(check.RowError);
+                EditErrors = string.Join("\n", lines);
+                return;
+            }
+            var e = new ASPxDataInsertingEventArgs();
+            foreach (string key in check.NewValues.Keys) e.NewValues[key] = check.NewValues[key];
+            RowInserting?.Invoke(this, e);
+        }
+    }
+}
