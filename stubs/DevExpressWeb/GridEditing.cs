@@ -5,6 +5,7 @@
 using System;
 using System.Collections.Generic;
 using System.Web;
+using DevExpress.Web.Data;
 
 namespace DevExpress.Web
 {
@@ -13,12 +14,6 @@ namespace DevExpress.Web
     public delegate void ASPxDataDeletingEventHandler(object sender, ASPxDataDeletingEventArgs e);
     public delegate void ASPxDataValidationEventHandler(object sender, ASPxDataValidationEventArgs e);
     public delegate void ASPxGridViewEditorEventHandler(object sender, ASPxGridViewEditorEventArgs e);
-
-    public partial class ASPxDataValidationEventArgs
-    {
-        public Dictionary<GridViewColumn, string> Errors { get; } = new Dictionary<GridViewColumn, string>();
-        public bool HasErrors { get { return Errors.Count > 0 || !string.IsNullOrEmpty(RowError); } }
-    }
 
     public partial class ValidationSettings
     {
@@ -55,5 +50,14 @@ namespace DevExpress.Web
             foreach (string key in check.NewValues.Keys) e.NewValues[key] = check.NewValues[key];
             RowInserting?.Invoke(this, e);
         }
+    }
+}
+
+namespace DevExpress.Web.Data
+{
+    public partial class ASPxDataValidationEventArgs
+    {
+        public Dictionary<DevExpress.Web.GridViewColumn, string> Errors { get; } = new Dictionary<DevExpress.Web.GridViewColumn, string>();
+        public bool HasErrors { get { return Errors.Count > 0 || !string.IsNullOrEmpty(RowError); } }
     }
 }

@@ -254,10 +254,10 @@ namespace EvlaVia.Classes
                 {
                     string[] p = f.Split(',');
                     if (p.Length < 8) continue;
-                    int n; int.TryParse(p[7], out n);
+                    int n, page; int.TryParse(p[7], out n); int.TryParse(p[5], out page);
                     signInfo.Add(new JalraVex.SignRequestSignInfo
                     {
-                        TokenID = tokenid, FieldType = p[6], SignLocation = p[1] + "," + p[2], SignSize = p[3] + "," + p[4], PageNum = p[5],
+                        TokenID = tokenid, FieldType = p[6], SignLocation = p[1] + "," + p[2], SignSize = p[3] + "," + p[4], PageNum = page,
                         SubTokenID = n >= 0 && n < recipients.Length ? recipients[n].SubTokenID : "", FileID = ids.Length > 0 ? ids[0].Trim() : ""
                     });
                 }
