@@ -37,6 +37,7 @@ rm -rf "$site" "$site-nginx" && mkdir -p "$site/bin" "$site/Upload" "$site/Temp"
 cp "$src"/bin/Debug/net48/*.dll "$site/bin/"
 cp "$src"/*.aspx "$src"/*.ashx "$src"/*.svc "$src/Global.asax" "$src/Web.config" "$site/"
 mkdir -p "$site/Controls" && cp "$src"/Controls/*.ascx "$site/Controls/"
+mkdir -p "$site/SignRequest" && cp "$src"/SignRequest/*.aspx "$site/SignRequest/"
 cp -r "$src/App_Themes" "$src/images" "$src/css" "$site/"
 sed -i "s/Data Source=127.0.0.1,[0-9]*;/Data Source=127.0.0.1,${SQLSTANDIN_PORT:-14333};/; s/Initial Catalog=DVSB;/Initial Catalog=${DVSB_DB:-DVSB};/" "$site/Web.config"
 

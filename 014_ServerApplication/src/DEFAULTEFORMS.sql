@@ -86,3 +86,8 @@ GO
 -- 023 (NewCabinet, clsAudit): the default audit template AT00000000 with the events 015's Server Manager gives it.
 INSERT INTO AUDITTEMPLATE (AUDITTEMPID, AUDITFLG) VALUES ('AT00000000', '00000010000110111101001000000')
 GO
+-- 023 (CreateSignRequest): whether the sender is notified of his signature requests' progress (the page reads it
+-- on opening and stores the sender's last choice), for the defaults user and the administrator.
+INSERT INTO USER_SETTINGS (USERID, TAGCODE, DEFAULTVALUE, CURRENTVALUE) VALUES
+('UR0000', 'SignatureReqNotifyAllUsers', 'false', NULL), ('UR0001', 'SignatureReqNotifyAllUsers', 'false', 'false')
+GO

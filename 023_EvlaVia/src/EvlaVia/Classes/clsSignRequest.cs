@@ -106,9 +106,11 @@ namespace EvlaVia.Classes
             if (m.Rows.Count == 0) return "♠";
             AddHistory(val, subtokenid, null, "Opened", device);
             string stored = Convert.ToString(m.Rows[0]["PASSWORD"]);
-            // stored encrypted by JalraVex's SignRequestMaster, read back as its GetAllDetailsSignRequest does
-            bool decrypted = false;
-            string password = stored == "" ? "" : GalbeRio.ModMain.DecryptString(stored, "", ref decrypted) ?? "";
+            // stored encrypted by JalraVex's SignRequestMaster, read back as its GetAllDetailsSignRequest does; one that
+            // cannot be decrypted (the placeholder key) stays as stored, so that no typed password matches it
+            bool failed = false;
+            string password = stored == "" ? "" : GalbeRio.ModMain.DecryptString(stored, "", ref failed);
+            if (failed || password == null) password = stored;
             return (Convert.ToBoolean(m.Rows[0]["REQPSWD"]) ? password : "") + "♠" + subtokenid;
         }
 

@@ -1,0 +1,167 @@
+using System.Collections.Generic;
+using System.Net;
+using System.Net.Http;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>Public shares (SharedLinkConfig, ShareLink) and signature requests (CreateSignRequest, the outside
+    /// signer's SignRequest/WebForm1) over HTTP.</summary>
+    [Collection("site")]
+    public class PagesPart3cTests
+    {
+        readonly SiteFixture site;
+        readonly HttpClient http;
+        public PagesPart3cTests(SiteFixture site)
+        {
+            this.site = site;
+            http = Client(new CookieContainer());
+        }
+
+        static HttpClient Client(CookieContainer cookies)
+        {
+            var c = new HttpClient(new HttpClientHandler { CookieContainer = cookies, AllowAutoRedirect = false }) { Timeout = System.TimeSpan.FromMinutes(5) };
+            c.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
+            return c;
+        }
+
+        void Sql(string sql)
+        {
+            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
+            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
+            {
+                c.Open();
+                new System.Data.SqlClient.SqlCommand(sql, c).ExecuteNonQuery();
+            }
+        }
+
+        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
+
+        string Post(HttpClient client, string page, string html, Dictionary<string, string> values)
+        {
+            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
+            foreach (Match m in Regex.Matches(html, "<input type=\"hidden\" id=\"(hdn[A-Za-z]+)\" name=\"hdn[A-Za-z]+\" value=\"([^\"]*)\""))
+                if (!values.ContainsKey(m.Groups[1].Value)) values[m.Groups[1].Value] = WebUtility.HtmlDecode(m.Groups[2].Value);   // the page's hidden fields, as a browser posts them
+            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
+            return client.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result;
+        }
+
+        void LoginAdmin()
+        {
+            string page = http.GetStringAsync(site.Url + "Default.aspx").Result;
+            Post(http, "Default.aspx", page, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
+            http.GetStringAsync(site.Url + "Main.aspx").Wait();   // the explorer: the grid the share page updates, the libraries' connection
+        }
+
+        /// <summary>ADMIN makes a public link of the file (SharedLinkConfig, "SHARE"); its token, from the link shown.</summary>
+        string Share(string fileId, Dictionary<string, string> options)
+        {
+            string page = "SharedLinkConfig.aspx?MODE=N&FFID=" + fileId + "&NAMEPATH=Contracts";
+            string form = http.GetStringAsync(site.Url + page).Result;
+            string token = Regex.Match(form, "SharedLink.aspx\\?TokenID=([A-Za-z0-9]+)").Groups[1].Value;
+            Assert.NotEqual("", token);
+            options["__EVENTARGUMENT"] = "SHARE";
+            Assert.Contains("window.parent.closePublicLink(false);", Post(http, page, form, options));
+            return token;
+        }
+
+        [Fact]
+        public void AUserSharesAFilePubliclyAndAStrangerOpensItWithoutLoggingIn()
+        {
+            LoginAdmin();
+            string token = Share("FL00000001", new Dictionary<string, string>());
+            var stranger = Client(new CookieContainer());
+            string shared = WebUtility.HtmlDecode(stranger.GetStringAsync(site.Url + "ShareLink.aspx?TokenID=" + token).Result);
+            Assert.Matches("<td[^>]*>offer.txt</td>", shared);
+            Assert.DoesNotContain("promptPassword();", shared);
+        }
+
+        [Fact]
+        public void APublicLinkWithAPasswordOrPastItsExpiryListsNothing()
+        {
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000904', 'terms.txt', 'Terms', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x6869, 'N')");
+            LoginAdmin();
+            string token = Share("FL00000904", new Dictionary<string, string> { { "chkPassword", "chkPassword" }, { "txtPwd", "Secret#1" }, { "txtConfPwd", "Secret#1" } });
+            var stranger = Client(new CookieContainer());
+            string shared = stranger.GetStringAsync(site.Url + "ShareLink.aspx?TokenID=" + token).Result;
+            Assert.Contains("promptPassword();", shared);   // the password prompt comes first
+            Assert.DoesNotContain("terms.txt", shared);
+            // a link whose expiry date has passed: the page says so and lists nothing
+            Sql("INSERT INTO SHARELINK (TOKENID, FFID, USERID, SETPWD, EXPIREDT) VALUES ('expiredtoken01', 'FL00000904', 'UR0001', 0, DATEADD(DAY, -2, GETDATE()))");
+            string expired = stranger.GetStringAsync(site.Url + "ShareLink.aspx?TokenID=expiredtoken01").Result;
+            Assert.Contains("This link has expired.", expired);
+            Assert.DoesNotContain("terms.txt", expired);
+        }
+
+        [Fact]
+        public void ASignRequestChecksItsRecipientsAndOptionsBeforeItIsSent()
+        {
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000903', 'lease.pdf', 'Lease', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x25504446, 'N')");
+            Sql("UPDATE USERMASTER SET FULLNAME = 'Ada Admin' WHERE USERID = 'UR0001'");   // the page reads the sender's full name
+            LoginAdmin();
+            const string page = "CreateSignRequest.aspx?LOC=FL00000903&MODE=N";
+            string form = http.GetStringAsync(site.Url + page).Result;
+            Assert.Contains("lease.pdf", form);
+            var send = new Dictionary<string, string> { { "__EVENTARGUMENT", "SEND" }, { "chkExpiry", "chkExpiry" }, { "DTExpiry", System.DateTime.Today.AddDays(7).ToString("yyyy-MM-dd") } };
+            Assert.Contains("Please add a recipient.", Post(http, page, form, new Dictionary<string, string>(send)));
+            // a recipient with a malformed address is refused by the grid's row check
+            string refused = Post(http, page, form, new Dictionary<string, string> { { "__EVENTTARGET", "GRDRecep" }, { "__EVENTARGUMENT", "INSERTROW|RecptName=Erin+Signer&RecptEmail=erin-at-example" } });
+            Assert.DoesNotContain("erin-at-example", refused);
+            string added = Post(http, page, form, new Dictionary<string, string> { { "__EVENTTARGET", "GRDRecep" }, { "__EVENTARGUMENT", "INSERTROW|RecptName=Erin+Signer&RecptEmail=erin@example.org" } });
+            Assert.Matches("<td[^>]*>erin@example.org</td>", added);
+            // a password asked for and not given; an expiry date in the past
+            var noPassword = new Dictionary<string, string>(send) { { "chkPswd", "chkPswd" } };
+            Assert.Contains("Please enter the password.", Post(http, page, added, noPassword));
+            var past = new Dictionary<string, string>(send); past["DTExpiry"] = System.DateTime.Today.AddDays(-1).ToString("yyyy-MM-dd");
+            Assert.Contains("The expiry date cannot be before today.", Post(http, page, added, past));
+            Assert.Contains("CloseRequestWindow();", Post(http, page, added, new Dictionary<string, string>(send)).Replace("function CloseRequestWindow()", ""));
+        }
+
+        /// <summary>A request as CreateSignRequest saves it (JalraVex's SignRequestMaster calls this procedure): one
+        /// recipient, one file.</summary>
+        void AddRequest(string token, string subtoken, bool password, string expiry, int recipientStatus)
+        {
+            Sql("DECLARE @D DATETIME = " + (expiry ?? "NULL") + "; EXEC SIGNREQUEST_CREATENEWSIGNREQUEST @TOKENID = '" + token + "', @USERID = 'UR0001', @REQPSWD = " + (password ? 1 : 0) +
+                ", @PASSWORD = " + (password ? "'stored-cipher'" : "NULL") + ", @EXPIRY = " + (expiry == null ? "0" : "1") + ", @EXPIRYDATE = @D" +
+                ", @NOTIFY = '', @MESSAGE = 'Please sign the lease.', @CREATEDDATE = NULL, @STATUS = 0, @RECIPIENT_SUBTOKENID = '" + subtoken +
+                "', @RECIPIENT_ORDER = '0', @RECIPIENT_EMAIL = N'erin@example.org', @RECIPIENT_NAME = N'Erin Signer', @RECIPIENT_STATUS = '" + recipientStatus +
+                "', @FILEINFO_FILEID = 'FL00000001', @FILENAME_PATH = N'offer.txt', @SIGNINFO_FIELDTYPE = NULL, @SIGNINFO_SIGNLOCATION = NULL, @SIGNINFO_SIGNSIZE = NULL," +
+                " @SIGNINFO_SUBTOKENID = NULL, @SIGNINFO_FILEIDS = NULL, @SIGNINFO_PAGENUM = NULL");
+        }
+
+        [Fact]
+        public void AnOutsideSignerOpensTheSigningPageWithoutLoggingIn()
+        {
+            Sql("UPDATE USERMASTER SET FULLNAME = 'Ada Admin' WHERE USERID = 'UR0001'");
+            AddRequest("SIGNTOKEN0000000000000000000001", "SIGNSUB00000000000000000000001", false, null, 1);
+            var signer = Client(new CookieContainer());
+            const string page = "SignRequest/WebForm1.aspx?tokenid=SIGNTOKEN0000000000000000000001&subtokenid=SIGNSUB00000000000000000000001";
+            string form = WebUtility.HtmlDecode(signer.GetStringAsync(site.Url + page).Result);
+            Assert.Contains("Ada Admin", form);       // who asks
+            Assert.Contains("Erin,", form);           // the recipient's first name
+            Assert.Contains("<li>offer.txt</li>", form);
+            Assert.Contains("Please sign the lease.", form);
+            string opened = Post(signer, page, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "LOGIN♠Mozilla" } });
+            Assert.Contains("loadsignhtml('Sign.html?tokenid=SIGNTOKEN0000000000000000000001&subtokenid=SIGNSUB00000000000000000000001')", opened);
+        }
+
+        [Fact]
+        public void TheSigningPageRefusesAWrongPasswordAndSendsExpiredSignedAndIncompleteLinksOn()
+        {
+            AddRequest("SIGNTOKEN0000000000000000000002", "SIGNSUB00000000000000000000002", true, null, 1);
+            AddRequest("SIGNTOKEN0000000000000000000003", "SIGNSUB00000000000000000000003", false, "DATEADD(DAY, -1, GETDATE())", 1);
+            AddRequest("SIGNTOKEN0000000000000000000004", "SIGNSUB00000000000000000000004", false, null, 3);
+            var signer = Client(new CookieContainer());
+            string page = "SignRequest/WebForm1.aspx?tokenid=SIGNTOKEN0000000000000000000002&subtokenid=SIGNSUB00000000000000000000002";
+            string form = signer.GetStringAsync(site.Url + page).Result;
+            Assert.Contains("alert('Invalid password!')", Post(signer, page, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "LOGIN♠Mozilla" }, { "ASPxTextBox1", "guess" } }));
+            Assert.Contains("Success.aspx?nextrecp=expired&tokenid=SIGNTOKEN0000000000000000000003",
+                signer.GetStringAsync(site.Url + "SignRequest/WebForm1.aspx?tokenid=SIGNTOKEN0000000000000000000003&subtokenid=SIGNSUB00000000000000000000003").Result);
+            Assert.Contains("Success.aspx?nextrecp=signed&tokenid=SIGNTOKEN0000000000000000000004",
+                signer.GetStringAsync(site.Url + "SignRequest/WebForm1.aspx?tokenid=SIGNTOKEN0000000000000000000004&subtokenid=SIGNSUB00000000000000000000004").Result);
+            Assert.Contains("Success.aspx?nextrecp=-1&tokenid=SIGNTOKEN0000000000000000000004",
+                signer.GetStringAsync(site.Url + "SignRequest/WebForm1.aspx?tokenid=SIGNTOKEN0000000000000000000004").Result);
+        }
+    }
+}
