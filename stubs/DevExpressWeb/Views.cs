@@ -13,7 +13,7 @@ using System.Web.UI.WebControls;
 
 namespace DevExpress.Web
 {
-    public class ASPxGridViewExporter : ASPxWebControl
+    public partial class ASPxGridViewExporter : ASPxWebControl
     {
         public string GridViewID { get; set; }
         public string FileName { get; set; } = "Export";

@@ -12,6 +12,7 @@ using System.Drawing.Imaging;
 
 using System.Data.SqlClient;
 using DevExpress.Drawing;
+using DevExpress.BarCodes;
 using System.Drawing;
 using System.Text.RegularExpressions;
 

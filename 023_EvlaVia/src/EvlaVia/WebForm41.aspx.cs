@@ -38,7 +38,7 @@ namespace EvlaVia
 
                     string tokenid = string.IsNullOrEmpty(Request["tokenid"]) ? "" : Request["tokenid"].ToString().Trim();
 
-                    rptSignCertificateReport report = new rptSignCertificateReport();
+                    SignCertificate report = new SignCertificate();
                     DataSet ds = new DataSet();
                     ArrayList arl1 = new ArrayList();
                     ArrayList arl2 = new ArrayList();

@@ -251,7 +251,7 @@ namespace EvlaVia
                 SignRequestMaster _ObjDAL = new SignRequestMaster();
 
                 string tokenevents = string.IsNullOrEmpty(Request["tokenid"]) ? "" : Request["tokenid"].ToString().Trim();
-                rptSignCertificateReport Report = new rptSignCertificateReport();
+                SignCertificate Report = new SignCertificate();
                 string fileName = "Signature Certificate " + tokenevents;
                 string invalidChars = new string(Path.GetInvalidFileNameChars()) + new string(Path.GetInvalidPathChars());
                 for (int counter = 0; counter < invalidChars.Length; counter++)

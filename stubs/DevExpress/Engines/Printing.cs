@@ -21,7 +21,7 @@ namespace DevExpress.XtraPrinting
     public enum BrickAlignment { None, Near, Center, Far }
     public enum TextAlignment { TopLeft, TopCenter, TopRight, MiddleLeft, MiddleCenter, MiddleRight, BottomLeft, BottomCenter, BottomRight, TopJustify, MiddleJustify, BottomJustify }
     public class CsvExportOptions { }
-    public class PrintPreviewOptions { public ActionAfterExport ActionAfterExport { get; set; } public bool ShowOptionsBeforeExport { get; set; } = true; }
+    public class PrintPreviewOptions { public ActionAfterExport ActionAfterExport { get; set; } public bool ShowOptionsBeforeExport { get; set; } = true; public string DefaultFileName { get; set; } }
     public class ExportOptions { public PrintPreviewOptions PrintPreview { get; } = new PrintPreviewOptions(); public PdfExportOptions Pdf { get; } = new PdfExportOptions(); }
 
     public class XtraPageSettings
@@ -81,7 +81,7 @@ namespace DevExpress.XtraPrinting
         public PrintPreviewFormEx PreviewFormEx { get { if (preview == null || preview.IsDisposed) preview = new PrintPreviewFormEx(this); return preview; } }
     }
 
-    public class LinkBase : Component
+    public partial class LinkBase : Component
     {
         PrintingSystemBase ps;
         public PrintingSystemBase PrintingSystem { get { return ps ?? (ps = new PrintingSystem()); } set { ps = value; } }
