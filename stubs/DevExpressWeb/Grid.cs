@@ -17,7 +17,7 @@ namespace DevExpress.Web
 
     public class Paddings { public Unit Padding { get; set; } public Unit PaddingLeft { get; set; } public Unit PaddingRight { get; set; } public Unit PaddingTop { get; set; } public Unit PaddingBottom { get; set; } }
     public class BorderSettings { public BorderStyle BorderStyle { get; set; } public Unit BorderWidth { get; set; } public System.Drawing.Color BorderColor { get; set; } }
-    public class AppearanceStyle : TableItemStyle { public Paddings Paddings { get; } = new Paddings(); public BorderSettings Border { get; } = new BorderSettings(); }
+    public partial class AppearanceStyle : TableItemStyle { public Paddings Paddings { get; } = new Paddings(); public BorderSettings Border { get; } = new BorderSettings(); }
     public class EditPropertiesBase { public string DisplayFormatString { get; set; } public object DataSource { get; set; } public string TextField { get; set; } public string ValueField { get; set; } }
     public class GridViewDataColumnSettings { public DevExpress.Utils.DefaultBoolean AllowHeaderFilter { get; set; } public DevExpress.Utils.DefaultBoolean AllowSort { get; set; } public DevExpress.Utils.DefaultBoolean AllowAutoFilter { get; set; } }
 
@@ -57,7 +57,7 @@ namespace DevExpress.Web
     }
     public class GridViewDataDateColumn : GridViewDataColumn { public GridViewDataDateColumn() { } public GridViewDataDateColumn(string f) : base(f) { } public EditPropertiesBase PropertiesDateEdit { get { return PropertiesEdit; } } }
     public class GridViewDataComboBoxColumn : GridViewDataColumn { public GridViewDataComboBoxColumn() { } public GridViewDataComboBoxColumn(string f) : base(f) { } public EditPropertiesBase PropertiesComboBox { get { return PropertiesEdit; } } }
-    public class GridViewDataImageColumn : GridViewDataColumn { public GridViewDataImageColumn() { } public GridViewDataImageColumn(string f) : base(f) { } }
+    public partial class GridViewDataImageColumn : GridViewDataColumn { public GridViewDataImageColumn() { } public GridViewDataImageColumn(string f) : base(f) { } }
     public enum GridCommandButtonRenderMode { Default, Link, Image, Button }
     public class GridViewCommandColumn : GridViewColumn { public bool ShowSelectCheckbox { get; set; } public GridCommandButtonRenderMode ButtonRenderMode { get; set; } }
     public enum GridViewEditingMode { Inline, EditForm, EditFormAndDisplayRow, PopupEditForm, Batch }

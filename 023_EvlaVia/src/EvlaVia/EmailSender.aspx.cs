@@ -74,9 +74,9 @@ namespace EvlaVia
                         string StrVal = "";
 
                         if (Request["MODE"].Trim().ToString() == "ADD")
-                            Mode = EmailFileOpenMode.AddMode;
+                            Mode = EmailFileOpenMode.ADD;
                         else
-                            Mode = EmailFileOpenMode.EditMode;
+                            Mode = EmailFileOpenMode.EDIT;
                         EmailJobId = Convert.ToInt16(Request["ID"].Trim());
 
                         ViewState["OpenMode"] = (Request["MODE"].Trim() == "ADD" ? 0 : 1);
@@ -113,13 +113,13 @@ namespace EvlaVia
 
                         emailjobconfig = new EmailJobConfig();
 
-                        if (Mode == EmailFileOpenMode.AddMode)
+                        if (Mode == EmailFileOpenMode.ADD)
                         {
                             objDB.OpenConnection();
                             txtFromEmail.Text = objDB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='SMTPUSERNAME'", false).ToString();
                             spCount.Value = 0;
                         }
-                        if (Mode == EmailFileOpenMode.EditMode)
+                        if (Mode == EmailFileOpenMode.EDIT)
                         {
                             cmbApplyTo.ClientEnabled = true;
                             cmbInterval.ClientEnabled = true;
@@ -431,7 +431,7 @@ namespace EvlaVia
                         }
                         else if ((!Request[postEventArgumentID].Contains("NewFile##")) && (Request[postEventArgumentID].Contains("Save##")))
                         {
-                            Mode = (ViewState["OpenMode"].ToString() == "0" ? EmailFileOpenMode.AddMode : EmailFileOpenMode.EditMode);
+                            Mode = (ViewState["OpenMode"].ToString() == "0" ? EmailFileOpenMode.ADD : EmailFileOpenMode.EDIT);
                             if (SaveJob(Mode, emailjobconfig) == true)
                             {
                                 ObjWindowScheduler.TaskName = txtJobName.Text.Trim();
@@ -444,8 +444,8 @@ namespace EvlaVia
                                 ObjWindowScheduler.SendEmailInterval = (EmailInterval)cmbInterval.SelectedIndex;
                                 ObjWindowScheduler.EmailResendTime = tmTime.Text.Trim();
                                 ObjWindowScheduler.blnCreateSchedule = true;
-                                ObjWindowScheduler.OpenMode = Mode == EmailFileOpenMode.AddMode ? true : false;
-                                if (Mode == EmailFileOpenMode.EditMode)
+                                ObjWindowScheduler.OpenMode = Mode == EmailFileOpenMode.ADD ? true : false;
+                                if (Mode == EmailFileOpenMode.EDIT)
                                 {
                                     DeleteScheduler(ViewState["previousTaskname"].ToString());
                                 }
@@ -534,24 +534,24 @@ namespace EvlaVia
                 objEmailConfig.PropertyId = dsJobConfig.Tables[0].Rows[0]["RULEFORINDEX"].ToString();
                 if ((bool)dsJobConfig.Tables[0].Rows[0]["SENDEMAILDURATION"] == true)
                 {
-                    objEmailConfig.SendEmailDuration = EmailDuration.ON;
+                    objEmailConfig.SendEmailDuration = EmailDuration.After;
                 }
                 else
                 {
-                    objEmailConfig.SendEmailDuration = EmailDuration.OFF;
+                    objEmailConfig.SendEmailDuration = EmailDuration.Before;
                 }
                 objEmailConfig.SendEmailTime = Convert.ToInt16(dsJobConfig.Tables[0].Rows[0]["SENDEMAILTIME"]);
                 if ((int)dsJobConfig.Tables[0].Rows[0]["SENDEMAILINTERVAL"] == 0)
                 {
-                    objEmailConfig.SendEmailInterval = EmailInterval.DAYS;
+                    objEmailConfig.SendEmailInterval = EmailInterval.Days;
                 }
                 else if ((int)dsJobConfig.Tables[0].Rows[0]["SENDEMAILINTERVAL"] == 1)
                 {
-                    objEmailConfig.SendEmailInterval = EmailInterval.WEEKS;
+                    objEmailConfig.SendEmailInterval = EmailInterval.Weeks;
                 }
                 else
                 {
-                    objEmailConfig.SendEmailInterval = EmailInterval.MONTHS;
+                    objEmailConfig.SendEmailInterval = EmailInterval.Months;
                 }
 
                 if ((bool)dsJobConfig.Tables[0].Rows[0]["EMAILAMPM"] == true)
@@ -578,8 +578,8 @@ namespace EvlaVia
                 objEmailConfig.QualifyExact = (bool)dsJobConfig.Tables[0].Rows[0]["QUALIFYEXACT"];
                 objEmailConfig.Weekday = int.Parse(dsJobConfig.Tables[0].Rows[0]["WEEKDAY"].ToString());
                 objEmailConfig.Monthday = int.Parse(dsJobConfig.Tables[0].Rows[0]["MONTHDAY"].ToString());
-                objEmailConfig.UserName = dsJobConfig.Tables[0].Rows[0]["USERNAME"].ToString();
-                ViewState["JobUserName"] = objEmailConfig.UserName;
+                objEmailConfig.Username = dsJobConfig.Tables[0].Rows[0]["USERNAME"].ToString();
+                ViewState["JobUserName"] = objEmailConfig.Username;
 
                 objEmailConfig.Runjob = (int)dsJobConfig.Tables[0].Rows[0]["RUNJOB"];
 
@@ -699,7 +699,7 @@ namespace EvlaVia
                     ScriptManager.RegisterClientScriptBlock(Page, Page.GetType(), "", string.Format(@"alert(""" + Resources.messages.AES23 + @"\n{0}"");", ""), true);
                     return false;
                 }
-                if (mode == EmailFileOpenMode.EditMode)
+                if (mode == EmailFileOpenMode.EDIT)
                 {
                     objDB.cmdExecuteNonQuery("DELETE FROM EMAILJOBATTACHMENTS WHERE JOBID='" + Convert.ToInt16(ViewState["EmailJobID"].ToString()).ToString() + "'", null, null, null, null);
                 }
@@ -815,7 +815,7 @@ namespace EvlaVia
                     emailjobconfig.EmailBody = ""; 
                 }
                 emailjobconfig.AttachmentFileNamePath = new List<string>();
-                if (Mode == EmailFileOpenMode.AddMode)
+                if (Mode == EmailFileOpenMode.ADD)
                 {
                     emailjobconfig.Lastrundate = System.DBNull.Value.ToString();
                 }
@@ -840,7 +840,7 @@ namespace EvlaVia
                     }
                 }
 
-                if (Mode == EmailFileOpenMode.AddMode)
+                if (Mode == EmailFileOpenMode.ADD)
                 {
                     emailjobconfig.JobOwner = clsAppSetting.ApplicationSetting.UserID.ToString();
                 }
@@ -849,20 +849,20 @@ namespace EvlaVia
                     emailjobconfig.JobOwner = ViewState["JobUserName"].ToString();
                 }
                 paramName.Add("MODE");
-                if (mode == EmailFileOpenMode.AddMode) { paramVal.Add(0); } else { paramVal.Add(1); }
+                if (mode == EmailFileOpenMode.ADD) { paramVal.Add(0); } else { paramVal.Add(1); }
                 dflag.Add(1);
                 dtypes.Add(SqlDbType.Int);
                 dSize.Add(4);
 
                 paramName.Add("JOBID");
-                if (mode == EmailFileOpenMode.AddMode) { paramVal.Add(DBNull.Value); }
+                if (mode == EmailFileOpenMode.ADD) { paramVal.Add(DBNull.Value); }
                 else { paramVal.Add(Convert.ToInt16(ViewState["EmailJobID"].ToString())); }
                 dflag.Add(3);
                 dtypes.Add(SqlDbType.Int);
                 dSize.Add(4);
 
                 paramName.Add("ISENABLE");
-                if (mode == EmailFileOpenMode.EditMode) { paramVal.Add(emailjobconfig.IsEnable); } else { paramVal.Add(1); }
+                if (mode == EmailFileOpenMode.EDIT) { paramVal.Add(emailjobconfig.IsEnable); } else { paramVal.Add(1); }
                 dflag.Add(1);
                 dtypes.Add(SqlDbType.Bit);
                 dSize.Add(1);
@@ -985,7 +985,7 @@ namespace EvlaVia
                     dSize.Add(emailjobconfig.EmailBody.Length);
 
                 paramName.Add("LASTRUNDATE");
-                if (mode == EmailFileOpenMode.AddMode) { paramVal.Add(DBNull.Value); }
+                if (mode == EmailFileOpenMode.ADD) { paramVal.Add(DBNull.Value); }
                 else
                 {
                     if (emailjobconfig.Lastrundate == "")

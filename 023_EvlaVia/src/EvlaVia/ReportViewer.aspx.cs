@@ -611,7 +611,7 @@ namespace EvlaVia
 
         private void fillsearchforreport(Report_Master rep)
         {
-            Search smain = new Search();
+            Classes.Search smain = new Classes.Search();
             smain.blnFromReport = true;
             smain.strreportid = rep.REPORTID;
             DataSet dssavesearch = smain.CreateSaveSearch();
@@ -642,7 +642,7 @@ namespace EvlaVia
                 // logged-in user's id. An empty value means no checked-out filter.
                 if (rep.CHECKEDBY == "-1")
                 {
-                    drss["CHECKEDBY"] = Classes.clsAppSetting.ApplicationSetting.UserID;
+                    drss["CHECKEDBY"] = clsAppSetting.ApplicationSetting.UserID;
                 }
                 else
                 {

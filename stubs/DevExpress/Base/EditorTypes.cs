@@ -46,6 +46,10 @@ namespace DevExpress.XtraEditors.Controls
             if (image == null) return null;
             using (var ms = new System.IO.MemoryStream()) { image.Save(ms, format); return ms.ToArray(); }
         }
+        public static System.Drawing.Image FromByteArray(byte[] bytes)
+        {
+            return bytes == null || bytes.Length == 0 ? null : System.Drawing.Image.FromStream(new System.IO.MemoryStream(bytes));
+        }
     }
 
     public enum BorderStyles { Default, NoBorder, Simple, Flat, HotFlat, UltraFlat, Style3D, Office2003 }

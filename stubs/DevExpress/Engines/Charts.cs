@@ -24,7 +24,7 @@ namespace DevExpress.XtraCharts
     public class XYDiagram : Diagram { public bool Rotated { get; set; } }
     public class SimpleDiagram : Diagram { }
 
-    public class Series
+    public partial class Series
     {
         public Series() { }
         public Series(string name, ViewType viewType) { Name = name; ViewType = viewType; }

@@ -17,6 +17,9 @@ namespace EvlaVia.Classes
         public bool blnquicksearch { get; set; }
         /// <summary>Files under a retention policy are listed too.</summary>
         public bool blnShowRetentionRecords { get; set; }
+        /// <summary>A report's search (ReportViewer): JalraVex's search for the report strreportid.</summary>
+        public bool blnFromReport { get; set; }
+        public string strreportid { get; set; }
         public enum ECalledFrom { FromEvlaVia, FromProfileSearch }
         public ECalledFrom StrCalledFrom { get; set; }
 
@@ -70,6 +73,7 @@ namespace EvlaVia.Classes
                 Assign(search, ss.Rows[ss.Rows.Count - 1]);
                 if (StrCalledFrom == ECalledFrom.FromProfileSearch) search.CalledFrom = JalraVex.Search.eCalledFrom.FromProfileSearch;
                 else if (blnquicksearch) search.CalledFrom = JalraVex.Search.eCalledFrom.FromQuickSearch;
+                if (blnFromReport) { search.CalledFrom = JalraVex.Search.eCalledFrom.FromReport; search.ReportID = strreportid ?? ""; }
                 search.Archived = blnShowRetentionRecords || search.Archived;
                 var profiles = new List<JalraVex.SearchProfile>();
                 if (dsSaveSearch.Tables["SSPROFILE"] != null)
