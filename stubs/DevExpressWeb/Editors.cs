@@ -125,7 +125,7 @@ namespace DevExpress.Web
             base.AddAttributesToRender(writer);
         }
     }
-    public class ASPxTextBox : ASPxTextBoxBase { }
+    public partial class ASPxTextBox : ASPxTextBoxBase { }
 
     public class EditButton { public string Text { get; set; } public bool Visible { get; set; } = true; }
     public class ASPxButtonEditBase : ASPxTextBoxBase { public List<EditButton> Buttons { get; } = new List<EditButton>(); }

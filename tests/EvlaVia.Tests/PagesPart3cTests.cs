@@ -163,5 +163,25 @@ namespace EvlaVia.Tests
             Assert.Contains("Success.aspx?nextrecp=-1&tokenid=SIGNTOKEN0000000000000000000004",
                 signer.GetStringAsync(site.Url + "SignRequest/WebForm1.aspx?tokenid=SIGNTOKEN0000000000000000000004").Result);
         }
+        [Fact]
+        public void AUserAsksForFilesAndAStrangerOpensTheUploadPageWithoutLoggingIn()
+        {
+            Sql("UPDATE USERMASTER SET FULLNAME = 'Ada Admin' WHERE USERID = 'UR0001'");
+            LoginAdmin();
+            const string page = "createreqlink.aspx?MODE=N&LOC=FD00000001";
+            string form = http.GetStringAsync(site.Url + page).Result;
+            string token = Regex.Match(form, "id=\"hdnTokenID\" name=\"hdnTokenID\" value=\"([0-9A-F]{32})\"").Groups[1].Value;
+            Assert.NotEqual("", token);
+            string saved = Post(http, page, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SHARE##" }, { "txtTitle", "Contracts" }, { "txtSubject", "Your documents" }, { "tknEmail", "someone@example.org" } });
+            Assert.Contains("CloseRequestWindow();", saved.Replace("function CloseRequestWindow()", ""));
+            var stranger = Client(new CookieContainer());
+            string upload = stranger.GetStringAsync(site.Url + "requestlink.aspx?tokenid=" + token).Result;
+            Assert.Contains(">Contracts</span>", upload);                       // the link's title
+            Assert.Matches("<span id=\"lblExpire1\"[^>]*display:none", upload);   // not expired
+            // an unknown token: the page says the link does not exist
+            string unknown = stranger.GetStringAsync(site.Url + "requestlink.aspx?tokenid=NOSUCHTOKEN").Result;
+            Assert.DoesNotMatch("<span id=\"lblExpire1\"[^>]*display:none", unknown);
+            Assert.Contains("This link does not exist or has expired.", unknown);
+        }
     }
 }

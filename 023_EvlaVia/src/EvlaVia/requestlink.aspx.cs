@@ -329,7 +329,8 @@ namespace EvlaVia
                                 }
                             }
 
-                            ScriptManager.RegisterStartupScript(this, GetType(), "alert", "maxfilecount=" + Upload.ValidationSettings.MaxFileCount.ToString() + ";", true);
+                            // (the page's own script manager: Mono's ScriptManager.RegisterStartupScript needs it registered, which happens only at Init)
+                            ClientScript.RegisterStartupScript(GetType(), "alert", "maxfilecount=" + Upload.ValidationSettings.MaxFileCount.ToString() + ";", true);
                         }
                     }
                     else
