@@ -42,13 +42,13 @@ namespace EvlaVia.SignRequest
         protected HtmlButton Rcptmovebtn0;
         protected HtmlInputText RcptName0;
         protected HtmlButton AdrsBkbtn0;
-        protected HtmlInputGenericControl RcptEmail0;
+        protected HtmlInputText RcptEmail0;   // (HtmlInputGenericControl, which Mono's System.Web lacks)
         protected HtmlButton DelRcpt0;
         protected HtmlButton btnNewRow0;
         protected HtmlInputCheckBox chkPswd;
         protected HtmlInputText txtPswd;
         protected HtmlInputCheckBox ChkExpiry;
-        protected HtmlInputGenericControl ExpiryDate;
+        protected HtmlInputText ExpiryDate;   // (HtmlInputGenericControl, which Mono's System.Web lacks)
         protected HtmlTextArea txtMessage;
         protected UpdatePanel upNotifyUser;
         protected UCAttachment AttachNotifyUser;
