@@ -228,7 +228,7 @@ namespace EvlaVia.SignRequest
                             c1.Width = "20px";
                             c1.Align = "Center";
 
-                            c1.Attributes["style"] = "padding-left:3px !important; padding-right:0px; padding-top:0px; padding-left:0px;border-left: none;border-right: none;";
+                            c1.Attributes["style"] = "padding-left:3px !important; padding-right:0px; padding-top:0px; border-left: none;border-right: none;";   // padding-left once: Mono refuses a style naming it twice (browsers apply the !important one)
                             System.Web.UI.WebControls.Image i = new System.Web.UI.WebControls.Image();
                             i.ImageUrl = "../images/Folder/pdf.png";
                             c1.Controls.Add(i);
@@ -1245,7 +1245,7 @@ namespace EvlaVia.SignRequest
 
                     c1.Width = "20px";
                     c1.Align = "Center";
-                    c1.Attributes["style"] = "padding-left:3px !important; padding-right:0px; padding-top:0px; padding-left:0px;border-left: none;border-right: none;";
+                    c1.Attributes["style"] = "padding-left:3px !important; padding-right:0px; padding-top:0px; border-left: none;border-right: none;";   // padding-left once: Mono refuses a style naming it twice (browsers apply the !important one)
 
                     System.Web.UI.WebControls.Image i = new System.Web.UI.WebControls.Image();
                     i.ImageUrl = "../images/Folder/pdf.png";
