@@ -144,6 +144,12 @@ namespace EvlaVia.Tests
             Assert.Contains("Please sign the lease.", form);
             string opened = Post(signer, page, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "LOGIN♠Mozilla" } });
             Assert.Contains("loadsignhtml('Sign.html?tokenid=SIGNTOKEN0000000000000000000001&subtokenid=SIGNSUB00000000000000000000001')", opened);
+            // the signing pad asks the page for the request's files (a page method): the recipient has now viewed it
+            string files = signer.PostAsync(site.Url + "SignRequest/WebForm1.aspx/getfilelist", new StringContent(
+                "{\"val\":\"SIGNTOKEN0000000000000000000001\",\"subtokenid\":\"SIGNSUB00000000000000000000001\",\"device\":\"Mozilla\"}",
+                System.Text.Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Result;
+            Assert.Contains("offer.txt", files);
+            Assert.Contains("FL00000001", files);
         }
 
         [Fact]
