@@ -1709,3 +1709,37 @@ ALTER TABLE WFINSTANCEMASTER ADD INSTANCELOCKBY NVARCHAR(MAX) NULL
 GO
 ALTER TABLE WFINSTANCEMASTER ADD INSTANCEVIEWBY NVARCHAR(MAX) NULL
 GO
+-- ==== 023 EvlaVia: tasks (DocumentTask, TaskMain, TaskNotes, TaskMembers, Task_Show_RightPnl) ====
+-- A task out is new to its assignee until he opens it (NEWTASKFLAG Y); a note from the one side is unread on the
+-- other (USERNOTEFLAG: the assignee has an unread note, OWNERNOTEFLAG: the owner has).
+ALTER TABLE TASKROUTING ADD NEWTASKFLAG CHAR(1) NULL DEFAULT 'Y'
+GO
+ALTER TABLE TASKROUTING ADD USERNOTEFLAG CHAR(1) NULL
+GO
+ALTER TABLE TASKROUTING ADD OWNERNOTEFLAG CHAR(1) NULL
+GO
+-- The files and folders (FILEID: FL... or FD...) attached to a task, by whom (USERID), with the remarks.
+CREATE TABLE TASKDOCUMENTS (
+    TASKID VARCHAR(10) NOT NULL,
+    FILEID VARCHAR(10) NOT NULL,
+    USERID CHAR(6) NULL,
+    REMARKS NVARCHAR(MAX) NULL,
+    ADDEDDATE DATETIME NULL DEFAULT GETDATE()
+)
+GO
+-- A task's notes and events (USERTYPE O: the owner's note, M: the assignee's, S: an event the system writes).
+CREATE TABLE TASKNOTES (
+    NOTEID INT IDENTITY(1,1) NOT NULL PRIMARY KEY,
+    TASKID VARCHAR(10) NOT NULL,
+    NOTE NVARCHAR(MAX) NULL,
+    USERTYPE CHAR(1) NULL,
+    USERID CHAR(6) NULL,
+    NOTEDATE DATETIME NULL DEFAULT GETDATE()
+)
+GO
+-- A user's favourite task members (the "favourites" list of DocumentTask, kept by TaskMembers).
+CREATE TABLE TASKMEMBER (
+    USERID CHAR(6) NOT NULL,
+    MEMBERID CHAR(6) NOT NULL
+)
+GO
