@@ -505,6 +505,25 @@ namespace DevExpress.Web
             base.AddAttributesToRender(writer);
         }
         protected override void OnPreRender(EventArgs e) { base.OnPreRender(e); if (Page != null) Page.RegisterRequiresRaiseEvent(this); }
+        // A button of a group (GroupName) keeps its checked state in a hidden input, set by the page's client script and
+        // read back on a post-back before the page loads.
+        protected override void OnInit(EventArgs e)
+        {
+            base.OnInit(e);
+            string posted = string.IsNullOrEmpty(GroupName) || Page == null || !Page.IsPostBack ? null : Page.Request.Form[UniqueID + "$Checked"];
+            if (posted != null) Checked = posted == "1";
+        }
+        protected override void Render(HtmlTextWriter writer)
+        {
+            base.Render(writer);
+            if (string.IsNullOrEmpty(GroupName)) return;
+            writer.AddAttribute(HtmlTextWriterAttribute.Type, "hidden");
+            writer.AddAttribute(HtmlTextWriterAttribute.Id, ClientID + "_Checked");
+            writer.AddAttribute(HtmlTextWriterAttribute.Name, UniqueID + "$Checked");
+            writer.AddAttribute(HtmlTextWriterAttribute.Value, Checked ? "1" : "0");
+            writer.RenderBeginTag(HtmlTextWriterTag.Input);
+            writer.RenderEndTag();
+        }
     }
 
     /// <summary>File upload: an input of type file; FileUploadComplete is raised for each posted file.</summary>

@@ -276,7 +276,7 @@ namespace EvlaVia
             List<object> items = GrdMain.GetSelectedFieldValues("TASKID;PRIORITY;STATUS");
             if (items.Count > 0)
             {
-                string[] arr = items[0].ToString().Split(new string[] { "|" }, StringSplitOptions.None);
+                string[] arr = string.Join("|", (object[])items[0]).Split(new string[] { "|" }, StringSplitOptions.None);
                 string Priority = arr[1];
                 string Status = arr[2];
 

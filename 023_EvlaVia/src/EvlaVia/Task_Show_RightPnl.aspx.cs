@@ -66,7 +66,7 @@ namespace EvlaVia
         protected void PnlTasks_BtnDeleteTask_Click(object sender, ImageClickEventArgs e)
         {
 
-            string[] strTaskData = ((List<object>)GrdDocumentTasks.GetSelectedFieldValues("TASKID;PRIORITY;STATUS;OWNERID;TASKTYPE"))[0].ToString().Split(new string[] { "|" }, StringSplitOptions.None);
+            string[] strTaskData = string.Join("|", (object[])((List<object>)GrdDocumentTasks.GetSelectedFieldValues("TASKID;PRIORITY;STATUS;OWNERID;TASKTYPE"))[0]).Split(new string[] { "|" }, StringSplitOptions.None);
             new ClsDocumentTasks().DeleteTask(false, strTaskData[0], strTaskData[4]);
             ShowDocumentTasksPanel(PnlTasks_TxtFFIDs.Get("FFID").ToString());
         }
@@ -75,7 +75,7 @@ namespace EvlaVia
         {
             clsSQLDBOperation objDB = new clsSQLDBOperation(Common.GetConnStr());
             objDB.OpenConnection();
-            string[] strTaskData = ((List<object>)GrdDocumentTasks.GetSelectedFieldValues("TASKID;PRIORITY;STATUS;OWNERID;TASKTYPE"))[0].ToString().Split(new string[] { "|" }, StringSplitOptions.None);
+            string[] strTaskData = string.Join("|", (object[])((List<object>)GrdDocumentTasks.GetSelectedFieldValues("TASKID;PRIORITY;STATUS;OWNERID;TASKTYPE"))[0]).Split(new string[] { "|" }, StringSplitOptions.None);
             //Update the priority.
             ClsDocumentTasks objTasks = new ClsDocumentTasks();
             objTasks.SetPriority(PnlTasks_BtnPriority.CommandArgument, strTaskData[0], strTaskData[4]);
@@ -114,7 +114,7 @@ namespace EvlaVia
         protected void PnlTasks_BtnMark_Command(object sender, CommandEventArgs e)
         {
 
-            string[] strTaskData = ((List<object>)GrdDocumentTasks.GetSelectedFieldValues("TASKID;PRIORITY;STATUS;OWNERID;TASKTYPE"))[0].ToString().Split(new string[] { "|" }, StringSplitOptions.None);
+            string[] strTaskData = string.Join("|", (object[])((List<object>)GrdDocumentTasks.GetSelectedFieldValues("TASKID;PRIORITY;STATUS;OWNERID;TASKTYPE"))[0]).Split(new string[] { "|" }, StringSplitOptions.None);
             ClsDocumentTasks objTasks = new ClsDocumentTasks();
             objTasks.SetStatus(PnlTasks_BtnMark.CommandArgument, strTaskData[0], strTaskData[4]);
 
@@ -135,7 +135,7 @@ namespace EvlaVia
 
             if (GrdDocumentTasks.Selection.Count > 0)
             {
-                string[] strTaskData = ((List<object>)GrdDocumentTasks.GetSelectedFieldValues("TASKID;PRIORITY;STATUS;OWNERID;TASKTYPE"))[0].ToString().Split(new string[] { "|" }, StringSplitOptions.None);
+                string[] strTaskData = string.Join("|", (object[])((List<object>)GrdDocumentTasks.GetSelectedFieldValues("TASKID;PRIORITY;STATUS;OWNERID;TASKTYPE"))[0]).Split(new string[] { "|" }, StringSplitOptions.None);
                 PnlTasks_BtnEditTask.Enabled = true;
                 if (strTaskData[3] == clsAppSetting.ApplicationSetting.UserID)
                 {
