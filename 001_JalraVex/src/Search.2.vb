@@ -183,13 +183,16 @@ Partial Public Class Search
     Private Function ProfileCondition(ByVal table As String, ByVal key As String) As String
         Dim strCond As String = ""
         For Each sp As SearchProfile In PROFILEDETAILS
-            Dim strOne As String = "F.PROFID=" & Lit(sp.Profileid)
-            If sp.Propertyid <> "-99" Then
+            ' any profile (the web pages store 000000, the explorer -99) and any index add no test
+            Dim strOne As String = If(sp.Profileid = "" OrElse sp.Profileid = "-99" OrElse sp.Profileid = "000000", "1=1", "F.PROFID=" & Lit(sp.Profileid))
+            If sp.Propertyid <> "" AndAlso sp.Propertyid <> "-99" Then
                 Dim strTest As String
-                Select Case (sp.Criteria & "").ToUpperInvariant
+                ' the web pages store the criterion as its shown text (Is equal to, Is less than, ...)
+                Dim strCrit As String = (sp.Criteria & "").Trim.ToUpperInvariant.Replace("IS ", "").Replace(" TO", "")
+                Select Case strCrit
                     Case "CONTAINS" : strTest = "P.PROPERTYVALUE LIKE " & Lit("%" & sp.PropertyValue & "%")
-                    Case "IS", "=" : strTest = "P.PROPERTYVALUE=" & Lit(sp.PropertyValue)
-                    Case Else : strTest = "CONVERT(DATE,P.PROPERTYVALUE) " & DateOp(sp.Criteria) & " CONVERT(DATE," & Lit(sp.PropertyValue) & ")"
+                    Case "IS", "=", "EQUAL" : strTest = "P.PROPERTYVALUE=" & Lit(sp.PropertyValue)
+                    Case Else : strTest = "CONVERT(DATE,P.PROPERTYVALUE) " & DateOp(strCrit) & " CONVERT(DATE," & Lit(sp.PropertyValue) & ")"
                 End Select
                 strOne &= " AND EXISTS (SELECT 1 FROM " & table & " P WHERE P." & key & "=F." & key & " AND P.PROPERTYID=" & Lit(sp.Propertyid) & " AND " & strTest & ")"
             End If

@@ -1,10 +1,22 @@
 <%@ Page Language="C#" AutoEventWireup="true" Inherits="EvlaVia.AdvancedSearch" EnableEventValidation="false" %>
 <%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
-<%-- AdvancedSearch: the controls its code-behind declares, in their plainest working markup, with the events it handles (the
-     profile grid's row editing events are not joined: the grid stand-in has no edit form). --%>
+<%-- AdvancedSearch: the controls its code-behind declares, in their plainest working markup, with the events it handles. The
+     index-value conditions are edited in the profile grid's edit form (CustomEditFormTemplate): choosing a profile or an
+     index keeps it in hf and makes the form again for it; the save button updates the row. --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
-<head runat="server"><title>Advanced search</title><link rel="stylesheet" href="css/site.css" /></head>
+<head runat="server"><title>Advanced search</title><link rel="stylesheet" href="css/site.css" />
+<script type="text/javascript">
+  function HideProcessWindow() { }
+  function SetHf(key, value) { var hf = document.getElementById('hf'), o = JSON.parse(hf.value || '{}'); o[key] = value; hf.value = JSON.stringify(o); }
+  function ProfileEditor_SelectedIndexChanged(s, e) { SetHf('PROFILENAME', s.value); SetHf('PROPERTYNAME', '-99'); __doPostBack('gvprofile', 'STARTEDIT'); }
+  function PropertyEditor_SelectedIndexChanged(s, e) { SetHf('PROPERTYNAME', s.value); __doPostBack('gvprofile', 'STARTEDIT'); }
+  function CriteriaEditor_SelectedIndexChanged(s, e) { SetHf('CRITERIA', s.value); __doPostBack('gvprofile', 'STARTEDIT'); }
+  function PropertValueChanged(s, e) { }
+  function PropertyValueCombo_UserGroup_SelectedIndexChanged(s, e) { }
+  function UpdateButton_Click(s, e) { __doPostBack('gvprofile', 'UPDATEEDIT'); }
+  function CancelButton_Click(s, e) { __doPostBack('gvprofile', 'CANCELEDIT'); }
+</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
@@ -54,14 +66,14 @@
   <dx:ASPxCheckBox ID="chkFlag" runat="server" Text="Flag" />
   <dx:ASPxLabel ID="lblFlag" runat="server" Text="Flag" />
   <dx:ASPxComboBox ID="cmbFlag" runat="server" />
-  <asp:UpdatePanel ID="UPProfile" runat="server"><ContentTemplate>
+  <asp:UpdatePanel ID="UPProfile" runat="server" UpdateMode="Conditional"><ContentTemplate>
     <dx:ASPxCheckBox ID="chkProfileSearch" runat="server" Text="Index values" AutoPostBack="true" OnCheckedChanged="chkProfileSearch_CheckedChanged" />
     <dx:ASPxRadioButtonList ID="rdgProfileProp" runat="server" SelectedIndex="0"><Items>
       <dx:ListEditItem Text="All conditions" Value="0" /><dx:ListEditItem Text="Any condition" Value="1" />
     </Items></dx:ASPxRadioButtonList>
     <dx:ASPxButton ID="btnProfCond" runat="server" Text="Add condition" OnClick="btnProfCond_Click" />
     <dx:ASPxHiddenField ID="hf" runat="server" />
-    <dx:ASPxGridView ID="gvprofile" runat="server" KeyFieldName="ID">
+    <dx:ASPxGridView ID="gvprofile" runat="server" KeyFieldName="ID" OnRowUpdating="gvprofile_RowUpdating" OnRowDeleting="gvprofile_RowDeleting" OnRowDeleted="gvprofile_RowDeleted">
       <Columns>
         <dx:GridViewDataTextColumn FieldName="CONDITION" />
         <dx:GridViewDataTextColumn FieldName="PROFILENAME" />

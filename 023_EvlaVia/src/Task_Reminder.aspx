@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="true" Inherits="EvlaVia.Task_Reminder" EnableEventValidation="false" %>
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="EvlaVia.TaskReminder" EnableEventValidation="false" %>
 <%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
 <%-- Task_Reminder (TASKID, TASKTITLE, DUEDATE, MEMBERID, MEMBERNAME): a due task's reminder from the explorer; OK marks
      it done or snoozes it (hdnSelectedIndex: the chosen delay of cmbRemindMe, 0 none). --%>

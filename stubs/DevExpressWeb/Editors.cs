@@ -300,6 +300,13 @@ namespace DevExpress.Web
         public event CallbackEventHandlerBase Callback;
         protected override void OnPreRender(EventArgs e) { base.OnPreRender(e); }
         internal void RaiseCallback(string parameter) { Callback?.Invoke(this, new CallbackEventArgsBase(parameter)); }
+        // The page's client handler of a new selection runs when the list's choice changes (the list as its sender).
+        protected override void AddAttributesToRender(HtmlTextWriter writer)
+        {
+            string changed = ClientSideEvents.SelectedIndexChanged;
+            if (!string.IsNullOrEmpty(changed) && !AutoPostBack) writer.AddAttribute(HtmlTextWriterAttribute.Onchange, "(" + changed + ")(this, {});");
+            base.AddAttributesToRender(writer);
+        }
     }
 
     /// <summary>The selected items of a list.</summary>

@@ -300,9 +300,9 @@ namespace DevExpress.Web
                 }
             if (Templates.EditForm != null && editForm == null)
             {
-                editForm = new Control { ID = "editform" };
-                Templates.EditForm.InstantiateIn(editForm);
+                editForm = new GridViewEditFormTemplateContainer { ID = "editform" };
                 Controls.Add(editForm);
+                Templates.EditForm.InstantiateIn(editForm);
             }
         }
 
@@ -425,6 +425,61 @@ namespace DevExpress.Web
             }
             table.RenderEndTag(writer);
             if (IsEditing && editForm != null) editForm.RenderControl(writer);
+        }
+
+        // Row editing through the edit form: the row being edited is kept across post-backs; a post-back to the grid
+        // with "STARTEDIT|i" edits row i, "UPDATEEDIT" raises RowUpdating for the edited row (its key in Keys, the edit
+        // form's editors holding their posted values), "CANCELEDIT" ends the editing, "DELETEROW|i" raises RowDeleting
+        // (and RowDeleted) for row i. The edit form is made from Templates.EditForm when it is first needed.
+        public event EventHandler<DevExpress.Web.Data.ASPxDataUpdatingEventArgs> RowUpdating;
+        public event EventHandler<DevExpress.Web.Data.ASPxDataDeletingEventArgs> RowDeleting;
+        public event EventHandler<DevExpress.Web.Data.ASPxDataDeletedEventArgs> RowDeleted;
+        protected override void OnInit(EventArgs e) { base.OnInit(e); CustomCallback += EditCommand; }
+        protected override void OnPreRender(EventArgs e) { base.OnPreRender(e); if (IsEditing) EnsureEditForm(); }
+        protected override object SaveViewState() { return new Pair(base.SaveViewState(), EditingRowVisibleIndex); }
+        protected override void LoadViewState(object savedState)
+        {
+            var p = savedState as Pair;
+            base.LoadViewState(p == null ? savedState : p.First);
+            if (p != null && p.Second is int i && i >= 0) StartEdit(i);
+        }
+        void EnsureEditForm()
+        {
+            if (editForm != null || Templates.EditForm == null) return;
+            editForm = new GridViewEditFormTemplateContainer { ID = "editform" };
+            Controls.Add(editForm);
+            Templates.EditForm.InstantiateIn(editForm);
+            editForm.DataBind();
+            if (Page == null || !Page.IsPostBack) return;
+            var posted = new List<Control> { editForm };
+            for (int i = 0; i < posted.Count; i++) foreach (Control c in posted[i].Controls) posted.Add(c);
+            foreach (var c in posted.OfType<IPostBackDataHandler>()) c.LoadPostData(((Control)c).UniqueID, Page.Request.Form);
+        }
+        void EditCommand(object sender, ASPxGridViewCustomCallbackEventArgs e)
+        {
+            string[] p = (e.Parameters ?? "").Split('|');
+            if (!new[] { "STARTEDIT", "CANCELEDIT", "UPDATEEDIT", "DELETEROW" }.Contains(p[0])) return;
+            int row = p.Length > 1 ? int.Parse(p[1]) : EditingRowVisibleIndex;
+            object key = string.IsNullOrEmpty(KeyFieldName) ? row : GetRowValues(row, KeyFieldName);
+            switch (p[0])
+            {
+                case "STARTEDIT": StartEdit(row); break;
+                case "CANCELEDIT": CancelEdit(); break;
+                case "UPDATEEDIT":
+                    if (!IsEditing) break;
+                    EnsureEditForm();
+                    var u = new DevExpress.Web.Data.ASPxDataUpdatingEventArgs();
+                    u.Keys[KeyFieldName ?? ""] = key;
+                    RowUpdating?.Invoke(this, u);
+                    if (!u.Cancel) CancelEdit();
+                    break;
+                case "DELETEROW":
+                    var d = new DevExpress.Web.Data.ASPxDataDeletingEventArgs();
+                    d.Keys[KeyFieldName ?? ""] = key;
+                    RowDeleting?.Invoke(this, d);
+                    RowDeleted?.Invoke(this, new DevExpress.Web.Data.ASPxDataDeletedEventArgs { AffectedRecords = d.Cancel ? 0 : 1 });
+                    break;
+            }
         }
     }
 }

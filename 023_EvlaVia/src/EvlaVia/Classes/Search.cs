@@ -30,6 +30,9 @@ namespace EvlaVia.Classes
                 new SqlDataAdapter("SELECT * FROM SAVESEARCHPROFILE WHERE 1 = 0", con).FillSchema(ds, SchemaType.Source, "SSPROFILE");
             }
             foreach (DataTable t in ds.Tables) { t.PrimaryKey = new DataColumn[0]; foreach (DataColumn c in t.Columns) { c.AllowDBNull = true; c.ReadOnly = false; } }
+            // the search pages also keep the names and the index's data type on each condition
+            foreach (string name in new[] { "PROFILENAME", "PROPERTYNAME", "DATATYPE" })
+                if (!ds.Tables["SSPROFILE"].Columns.Contains(name)) ds.Tables["SSPROFILE"].Columns.Add(name);
             return ds;
         }
 
