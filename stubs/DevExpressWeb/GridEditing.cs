@@ -1,7 +1,7 @@
 // Stand-in for DevExpress.Web's grid row editing (added for the web client's signature-request page): a new row
 // posted back to the grid as "INSERTROW|field=value&field=value" (URL-encoded) is validated (RowValidating: its
-// Errors or RowError refuse it) and then handed to RowInserting; RowUpdating, RowDeleting and
-// CellEditorInitialize are there for markup that wires them. Upload validation's file count and size texts.
+// Errors or RowError refuse it) and then handed to RowInserting; CellEditorInitialize is there for markup that
+// wires it (RowUpdating and RowDeleting: Grid.cs). Upload validation's file count and size texts.
 using System;
 using System.Collections.Generic;
 using System.Web;
@@ -10,8 +10,6 @@ using DevExpress.Web.Data;
 namespace DevExpress.Web
 {
     public delegate void ASPxDataInsertingEventHandler(object sender, ASPxDataInsertingEventArgs e);
-    public delegate void ASPxDataUpdatingEventHandler(object sender, ASPxDataUpdatingEventArgs e);
-    public delegate void ASPxDataDeletingEventHandler(object sender, ASPxDataDeletingEventArgs e);
     public delegate void ASPxDataValidationEventHandler(object sender, ASPxDataValidationEventArgs e);
     public delegate void ASPxGridViewEditorEventHandler(object sender, ASPxGridViewEditorEventArgs e);
 
@@ -24,8 +22,6 @@ namespace DevExpress.Web
     public partial class ASPxGridView
     {
         public event ASPxDataInsertingEventHandler RowInserting;
-        public event ASPxDataUpdatingEventHandler RowUpdating;
-        public event ASPxDataDeletingEventHandler RowDeleting;
         public event ASPxDataValidationEventHandler RowValidating;
         public event ASPxGridViewEditorEventHandler CellEditorInitialize;
 
