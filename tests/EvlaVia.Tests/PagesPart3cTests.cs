@@ -59,7 +59,7 @@ namespace EvlaVia.Tests
         {
             string page = "SharedLinkConfig.aspx?MODE=N&FFID=" + fileId + "&NAMEPATH=Contracts";
             string form = http.GetStringAsync(site.Url + page).Result;
-            string token = Regex.Match(form, "SharedLink.aspx\\?TokenID=([A-Za-z0-9]+)").Groups[1].Value;
+            string token = Regex.Match(form, "ShareLink.aspx\\?TokenID=([A-Za-z0-9]+)").Groups[1].Value;
             Assert.NotEqual("", token);
             options["__EVENTARGUMENT"] = "SHARE";
             Assert.Contains("window.parent.closePublicLink(false);", Post(http, page, form, options));
