@@ -392,6 +392,7 @@ namespace DevExpress.Web
                     if (d != null && !string.IsNullOrEmpty(d.PropertiesEdit.DisplayFormatString) && v != null && !(v is DBNull))
                         text = string.Format(d.PropertiesEdit.DisplayFormatString.Contains("{") ? d.PropertiesEdit.DisplayFormatString : "{0:" + d.PropertiesEdit.DisplayFormatString + "}", v);
                     var cell = new TableCell { Text = cells.ContainsKey(i + "|" + c.Index) ? "" : HttpUtility.HtmlEncode(text) };
+                    if (c is GridViewDataImageColumn && cell.Text != "") cell.Text = "<img src=\"" + HttpUtility.HtmlAttributeEncode(text) + "\" alt=\"\" />";   // an image column shows the image its value names
                     cell.Attributes["data-field"] = c.FieldName ?? c.Name ?? "";
                     tr.Cells.Add(cell);
                     if (d != null) HtmlDataCellPrepared?.Invoke(this, new ASPxGridViewTableDataCellEventArgs(cell, d, i, key, v) { Grid = this });
