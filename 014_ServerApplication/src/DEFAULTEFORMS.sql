@@ -95,3 +95,8 @@ GO
 INSERT INTO USER_SETTINGS (USERID, TAGCODE, DEFAULTVALUE, CURRENTVALUE) VALUES
 ('UR0000', 'Advance_Search_Profile_Value', 'PF-999', NULL), ('UR0001', 'Advance_Search_Profile_Value', 'PF-999', 'PF-999')
 GO
+-- 023 (CreateSignRequest): whether the sender is notified of his signature requests' progress (the page reads it
+-- on opening and stores the sender's last choice), for the defaults user and the administrator.
+INSERT INTO USER_SETTINGS (USERID, TAGCODE, DEFAULTVALUE, CURRENTVALUE) VALUES
+('UR0000', 'SignatureReqNotifyAllUsers', 'false', NULL), ('UR0001', 'SignatureReqNotifyAllUsers', 'false', 'false')
+GO

@@ -22,7 +22,7 @@ namespace DevExpress.Web
     public enum CheckState { Checked, Unchecked, Indeterminate }
 
     public class RequiredFieldSettings { public bool IsRequired { get; set; } public string ErrorText { get; set; } }
-    public class ValidationSettings
+    public partial class ValidationSettings
     {
         public RequiredFieldSettings RequiredField { get; } = new RequiredFieldSettings();
         public string ValidationGroup { get; set; }
@@ -125,7 +125,7 @@ namespace DevExpress.Web
             base.AddAttributesToRender(writer);
         }
     }
-    public class ASPxTextBox : ASPxTextBoxBase { }
+    public partial class ASPxTextBox : ASPxTextBoxBase { }
 
     public class EditButton { public string Text { get; set; } public bool Visible { get; set; } = true; }
     public class ASPxButtonEditBase : ASPxTextBoxBase { public List<EditButton> Buttons { get; } = new List<EditButton>(); }
@@ -328,6 +328,9 @@ namespace DevExpress.Web
         protected override HtmlTextWriterTag TagKey { get { return DropDownStyle == DropDownStyle.DropDown ? HtmlTextWriterTag.Input : base.TagKey; } }
         protected override void AddAttributesToRender(HtmlTextWriter writer)
         {
+            // The page's client handler of a new selection runs when the list's choice changes (the list as its sender).
+            string changed = ClientSideEvents.SelectedIndexChanged;
+            if (!string.IsNullOrEmpty(changed) && !AutoPostBack) writer.AddAttribute(HtmlTextWriterAttribute.Onchange, "(" + changed + ")(this, {});");
             if (DropDownStyle == DropDownStyle.DropDown)
             {
                 writer.AddAttribute(HtmlTextWriterAttribute.Type, "text");
@@ -556,6 +559,25 @@ namespace DevExpress.Web
         }
         protected override void OnPreRender(EventArgs e) { base.OnPreRender(e); if (Page != null) Page.RegisterRequiresRaiseEvent(this); }
         public BackgroundImage BackgroundImage { get; } = new BackgroundImage();
+        // A button of a group (GroupName) keeps its checked state in a hidden input, set by the page's client script and
+        // read back on a post-back before the page loads.
+        protected override void OnInit(EventArgs e)
+        {
+            base.OnInit(e);
+            string posted = string.IsNullOrEmpty(GroupName) || Page == null || !Page.IsPostBack ? null : Page.Request.Form[UniqueID + "$Checked"];
+            if (posted != null) Checked = posted == "1";
+        }
+        protected override void Render(HtmlTextWriter writer)
+        {
+            base.Render(writer);
+            if (string.IsNullOrEmpty(GroupName)) return;
+            writer.AddAttribute(HtmlTextWriterAttribute.Type, "hidden");
+            writer.AddAttribute(HtmlTextWriterAttribute.Id, ClientID + "_Checked");
+            writer.AddAttribute(HtmlTextWriterAttribute.Name, UniqueID + "$Checked");
+            writer.AddAttribute(HtmlTextWriterAttribute.Value, Checked ? "1" : "0");
+            writer.RenderBeginTag(HtmlTextWriterTag.Input);
+            writer.RenderEndTag();
+        }
     }
 
     /// <summary>File upload: an input of type file; FileUploadComplete is raised for each posted file.</summary>

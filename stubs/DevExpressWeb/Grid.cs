@@ -17,7 +17,7 @@ namespace DevExpress.Web
 
     public class Paddings { public Unit Padding { get; set; } public Unit PaddingLeft { get; set; } public Unit PaddingRight { get; set; } public Unit PaddingTop { get; set; } public Unit PaddingBottom { get; set; } }
     public class BorderSettings { public BorderStyle BorderStyle { get; set; } public Unit BorderWidth { get; set; } public System.Drawing.Color BorderColor { get; set; } }
-    public class AppearanceStyle : TableItemStyle { public Paddings Paddings { get; } = new Paddings(); public BorderSettings Border { get; } = new BorderSettings(); public new DevExpress.Utils.DefaultBoolean Wrap { get { return base.Wrap ? DevExpress.Utils.DefaultBoolean.True : DevExpress.Utils.DefaultBoolean.False; } set { base.Wrap = value != DevExpress.Utils.DefaultBoolean.False; } } }
+    public partial class AppearanceStyle : TableItemStyle { public Paddings Paddings { get; } = new Paddings(); public BorderSettings Border { get; } = new BorderSettings(); public new DevExpress.Utils.DefaultBoolean Wrap { get { return base.Wrap ? DevExpress.Utils.DefaultBoolean.True : DevExpress.Utils.DefaultBoolean.False; } set { base.Wrap = value != DevExpress.Utils.DefaultBoolean.False; } } }
     public class EditPropertiesBase { public string DisplayFormatString { get; set; } public object DataSource { get; set; } public string TextField { get; set; } public string ValueField { get; set; } }
     public class GridViewDataColumnSettings { public DevExpress.Utils.DefaultBoolean AllowHeaderFilter { get; set; } public DevExpress.Utils.DefaultBoolean AllowSort { get; set; } public DevExpress.Utils.DefaultBoolean AllowAutoFilter { get; set; } }
 
@@ -57,7 +57,7 @@ namespace DevExpress.Web
     }
     public class GridViewDataDateColumn : GridViewDataColumn { public GridViewDataDateColumn() { } public GridViewDataDateColumn(string f) : base(f) { } public EditPropertiesBase PropertiesDateEdit { get { return PropertiesEdit; } } }
     public class GridViewDataComboBoxColumn : GridViewDataColumn { public GridViewDataComboBoxColumn() { } public GridViewDataComboBoxColumn(string f) : base(f) { } public EditPropertiesBase PropertiesComboBox { get { return PropertiesEdit; } } }
-    public class GridViewDataImageColumn : GridViewDataColumn { public GridViewDataImageColumn() { } public GridViewDataImageColumn(string f) : base(f) { } }
+    public partial class GridViewDataImageColumn : GridViewDataColumn { public GridViewDataImageColumn() { } public GridViewDataImageColumn(string f) : base(f) { } }
     public enum GridCommandButtonRenderMode { Default, Link, Image, Button }
     public class GridViewCommandColumn : GridViewColumn { public bool ShowSelectCheckbox { get; set; } public GridCommandButtonRenderMode ButtonRenderMode { get; set; } }
     public enum GridViewEditingMode { Inline, EditForm, EditFormAndDisplayRow, PopupEditForm, Batch }
@@ -183,7 +183,7 @@ namespace DevExpress.Web
         public int ScrollToVisibleIndexOnClient { get; set; } = -1;
     }
 
-    public class ASPxGridView : ASPxGridBase, IPostBackEventHandler
+    public partial class ASPxGridView : ASPxGridBase, IPostBackEventHandler
     {
         readonly List<object> rows = new List<object>();
         readonly Dictionary<string, GridViewDataItemTemplateContainer> cells = new Dictionary<string, GridViewDataItemTemplateContainer>();
@@ -300,9 +300,9 @@ namespace DevExpress.Web
                 }
             if (Templates.EditForm != null && editForm == null)
             {
-                editForm = new Control { ID = "editform" };
-                Templates.EditForm.InstantiateIn(editForm);
+                editForm = new GridViewEditFormTemplateContainer { ID = "editform" };
                 Controls.Add(editForm);
+                Templates.EditForm.InstantiateIn(editForm);
             }
         }
 
@@ -354,11 +354,12 @@ namespace DevExpress.Web
         }
 
         /// <summary>A post-back to the grid: "SELECT|i" selects (and focuses) a row, "CUSTOMBUTTON|id|i" a custom
-        /// button, anything else is the custom callback's parameter.</summary>
+        /// button, "INSERTROW|values" a new row (GridEditing.cs), anything else is the custom callback's parameter.</summary>
         public void RaisePostBackEvent(string eventArgument)
         {
             string[] p = (eventArgument ?? "").Split('|');
             if (p[0] == "SELECT" && p.Length > 1) { int i = int.Parse(p[1]); if (SettingsBehavior.AllowSelectSingleRowOnly) Selection.UnselectAll(); Selection.SelectRow(i); FocusedRowIndex = i; }
+            else if (p[0] == "INSERTROW" && p.Length > 1) InsertRow(eventArgument.Substring(10));
             else if (p[0] == "CUSTOMBUTTON" && p.Length > 2) CustomButtonCallback?.Invoke(this, new ASPxGridViewCustomButtonCallbackEventArgs { ButtonID = p[1], VisibleIndex = int.Parse(p[2]) });
             else CustomCallback?.Invoke(this, new ASPxGridViewCustomCallbackEventArgs(eventArgument));
         }
@@ -391,6 +392,7 @@ namespace DevExpress.Web
                     if (d != null && !string.IsNullOrEmpty(d.PropertiesEdit.DisplayFormatString) && v != null && !(v is DBNull))
                         text = string.Format(d.PropertiesEdit.DisplayFormatString.Contains("{") ? d.PropertiesEdit.DisplayFormatString : "{0:" + d.PropertiesEdit.DisplayFormatString + "}", v);
                     var cell = new TableCell { Text = cells.ContainsKey(i + "|" + c.Index) ? "" : HttpUtility.HtmlEncode(text) };
+                    if (c is GridViewDataImageColumn && cell.Text != "") cell.Text = "<img src=\"" + HttpUtility.HtmlAttributeEncode(text) + "\" alt=\"\" />";   // an image column shows the image its value names
                     cell.Attributes["data-field"] = c.FieldName ?? c.Name ?? "";
                     tr.Cells.Add(cell);
                     if (d != null) HtmlDataCellPrepared?.Invoke(this, new ASPxGridViewTableDataCellEventArgs(cell, d, i, key, v) { Grid = this });
@@ -425,6 +427,61 @@ namespace DevExpress.Web
             }
             table.RenderEndTag(writer);
             if (IsEditing && editForm != null) editForm.RenderControl(writer);
+        }
+
+        // Row editing through the edit form: the row being edited is kept across post-backs; a post-back to the grid
+        // with "STARTEDIT|i" edits row i, "UPDATEEDIT" raises RowUpdating for the edited row (its key in Keys, the edit
+        // form's editors holding their posted values), "CANCELEDIT" ends the editing, "DELETEROW|i" raises RowDeleting
+        // (and RowDeleted) for row i. The edit form is made from Templates.EditForm when it is first needed.
+        public event EventHandler<DevExpress.Web.Data.ASPxDataUpdatingEventArgs> RowUpdating;
+        public event EventHandler<DevExpress.Web.Data.ASPxDataDeletingEventArgs> RowDeleting;
+        public event EventHandler<DevExpress.Web.Data.ASPxDataDeletedEventArgs> RowDeleted;
+        protected override void OnInit(EventArgs e) { base.OnInit(e); CustomCallback += EditCommand; }
+        protected override void OnPreRender(EventArgs e) { base.OnPreRender(e); if (IsEditing) EnsureEditForm(); }
+        protected override object SaveViewState() { return new Pair(base.SaveViewState(), EditingRowVisibleIndex); }
+        protected override void LoadViewState(object savedState)
+        {
+            var p = savedState as Pair;
+            base.LoadViewState(p == null ? savedState : p.First);
+            if (p != null && p.Second is int i && i >= 0) StartEdit(i);
+        }
+        void EnsureEditForm()
+        {
+            if (editForm != null || Templates.EditForm == null) return;
+            editForm = new GridViewEditFormTemplateContainer { ID = "editform" };
+            Controls.Add(editForm);
+            Templates.EditForm.InstantiateIn(editForm);
+            editForm.DataBind();
+            if (Page == null || !Page.IsPostBack) return;
+            var posted = new List<Control> { editForm };
+            for (int i = 0; i < posted.Count; i++) foreach (Control c in posted[i].Controls) posted.Add(c);
+            foreach (var c in posted.OfType<IPostBackDataHandler>()) c.LoadPostData(((Control)c).UniqueID, Page.Request.Form);
+        }
+        void EditCommand(object sender, ASPxGridViewCustomCallbackEventArgs e)
+        {
+            string[] p = (e.Parameters ?? "").Split('|');
+            if (!new[] { "STARTEDIT", "CANCELEDIT", "UPDATEEDIT", "DELETEROW" }.Contains(p[0])) return;
+            int row = p.Length > 1 ? int.Parse(p[1]) : EditingRowVisibleIndex;
+            object key = string.IsNullOrEmpty(KeyFieldName) ? row : GetRowValues(row, KeyFieldName);
+            switch (p[0])
+            {
+                case "STARTEDIT": StartEdit(row); break;
+                case "CANCELEDIT": CancelEdit(); break;
+                case "UPDATEEDIT":
+                    if (!IsEditing) break;
+                    EnsureEditForm();
+                    var u = new DevExpress.Web.Data.ASPxDataUpdatingEventArgs();
+                    u.Keys[KeyFieldName ?? ""] = key;
+                    RowUpdating?.Invoke(this, u);
+                    if (!u.Cancel) CancelEdit();
+                    break;
+                case "DELETEROW":
+                    var d = new DevExpress.Web.Data.ASPxDataDeletingEventArgs();
+                    d.Keys[KeyFieldName ?? ""] = key;
+                    RowDeleting?.Invoke(this, d);
+                    RowDeleted?.Invoke(this, new DevExpress.Web.Data.ASPxDataDeletedEventArgs { AffectedRecords = d.Cancel ? 0 : 1 });
+                    break;
+            }
         }
     }
 }

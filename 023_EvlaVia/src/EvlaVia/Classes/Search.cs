@@ -17,6 +17,9 @@ namespace EvlaVia.Classes
         public bool blnquicksearch { get; set; }
         /// <summary>Files under a retention policy are listed too.</summary>
         public bool blnShowRetentionRecords { get; set; }
+        /// <summary>A report's search (ReportViewer): JalraVex's search for the report strreportid.</summary>
+        public bool blnFromReport { get; set; }
+        public string strreportid { get; set; }
         public enum ECalledFrom { FromEvlaVia, FromProfileSearch }
         public ECalledFrom StrCalledFrom { get; set; }
 
@@ -31,7 +34,7 @@ namespace EvlaVia.Classes
                 new SqlDataAdapter("SELECT * FROM SAVESEARCHPROFILE WHERE 1 = 0", con).FillSchema(ds, SchemaType.Source, "SSPROFILE");
             }
             foreach (DataTable t in ds.Tables) { t.PrimaryKey = new DataColumn[0]; foreach (DataColumn c in t.Columns) { c.AllowDBNull = true; c.ReadOnly = false; } }
-            // the names the search pages give a profile condition with its ids (as their saved-search query joins them)
+            // the search pages also keep the names and the index's data type on each condition
             foreach (string name in new[] { "PROFILENAME", "PROPERTYNAME", "DATATYPE" })
                 if (!ds.Tables["SSPROFILE"].Columns.Contains(name)) ds.Tables["SSPROFILE"].Columns.Add(name);
             return ds;
@@ -74,6 +77,7 @@ namespace EvlaVia.Classes
                 Assign(search, ss.Rows[ss.Rows.Count - 1]);
                 if (StrCalledFrom == ECalledFrom.FromProfileSearch) search.CalledFrom = JalraVex.Search.eCalledFrom.FromProfileSearch;
                 else if (blnquicksearch) search.CalledFrom = JalraVex.Search.eCalledFrom.FromQuickSearch;
+                if (blnFromReport) { search.CalledFrom = JalraVex.Search.eCalledFrom.FromReport; search.ReportID = strreportid ?? ""; }
                 search.Archived = blnShowRetentionRecords || search.Archived;
                 var profiles = new List<JalraVex.SearchProfile>();
                 if (dsSaveSearch.Tables["SSPROFILE"] != null)
