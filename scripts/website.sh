@@ -37,7 +37,7 @@ rm -rf "$site" "$site-nginx" && mkdir -p "$site/bin" "$site/Upload" "$site/Temp"
 cp "$src"/bin/Debug/net48/*.dll "$site/bin/"
 cp "$src"/*.aspx "$src"/*.ashx "$src"/*.svc "$src/Global.asax" "$src/Web.config" "$site/"
 mkdir -p "$site/Controls" && cp "$src"/Controls/*.ascx "$site/Controls/"
-cp -r "$src/App_Themes" "$src/images" "$src/css" "$site/"
+cp -r "$src/App_Themes" "$src/images" "$src/css" "$src/js" "$site/"
 sed -i "s/Data Source=127.0.0.1,[0-9]*;/Data Source=127.0.0.1,${SQLSTANDIN_PORT:-14333};/; s/Initial Catalog=DVSB;/Initial Catalog=${DVSB_DB:-DVSB};/" "$site/Web.config"
 
 # under Xvfb: the shared libraries (GalbeRio, JalraVex) are Windows Forms projects whose start needs a display

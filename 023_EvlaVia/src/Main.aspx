@@ -11,7 +11,7 @@
      tree (cabinets and folders), the file grid, the preview panel and the search box with the events it handles. --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
-<head runat="server"><title>Explorer</title><link rel="stylesheet" href="css/site.css" /></head>
+<head runat="server"><title>Explorer</title><link rel="stylesheet" href="css/site.css" /><script src="js/Main.js"></script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" EnablePageMethods="true" />
@@ -31,7 +31,7 @@
   <dx:ASPxCallback ID="callbackMain" runat="server" OnCallback="callbackMain_Callback" />
   <asp:HiddenField ID="hdn_Openvlt_Mode" runat="server" />
   <dx:ASPxHiddenField ID="xlsSize" runat="server" />
-  <dx:ASPxSplitter ID="ASPxSplitter1" runat="server" />
+  <dx:ASPxSplitter ID="ASPxSplitter1" runat="server"><Panes><dx:SplitterPane Name="Tree" /><dx:SplitterPane Name="Content"><Panes><dx:SplitterPane Name="Explorer"><Panes><dx:SplitterPane Name="Grid" /><dx:SplitterPane Name="DocViewer" /><dx:SplitterPane Name="Profile" /></Panes></dx:SplitterPane></Panes></dx:SplitterPane></Panes></dx:ASPxSplitter>
   <dx:ASPxPanel ID="ASPxPanel1" runat="server" />
   <asp:UpdatePanel ID="UPToolbar" runat="server" UpdateMode="Conditional" OnUnload="UPToolbar_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <asp:ImageButton ID="ImageButton1" runat="server" ImageUrl="~/images/blank.png" />
@@ -106,7 +106,7 @@
   <dx:ASPxLabel ID="stbarLic" runat="server" />
   <dx:ASPxLabel ID="stbarUser" runat="server" />
   <dx:ASPxCallbackPanel ID="cbPnlMenu" runat="server" />
-  <dx:ASPxPopupMenu ID="ContextMenuMainGrid" runat="server"><Items><dx:MenuItem Name="DocumentStatus" Text="Status" /><dx:MenuItem Name="EmailTemplate" Text="Email template" /></Items></dx:ASPxPopupMenu>
+  <dx:ASPxPopupMenu ID="ContextMenuMainGrid" runat="server"><Items><dx:MenuItem Name="DocumentStatus" Text="Status"><Items><dx:MenuItem Name="Clear Status" Text="Clear Status" /></Items></dx:MenuItem><dx:MenuItem Name="EmailTemplate" Text="Email template" /></Items></dx:ASPxPopupMenu>
   <dx:ASPxPopupMenu ID="ContextMenuWFGrid" runat="server" />
   <dx:ASPxPopupMenu ID="MnuWFAttachement" runat="server" />
   <dx:ASPxPopupMenu ID="ContextMenuShareLink" runat="server" />

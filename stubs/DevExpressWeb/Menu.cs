@@ -117,6 +117,37 @@ namespace DevExpress.Web
             }
             w.RenderEndTag();
         }
+        // The items (those of the markup and those the page added or changed) are kept in the view state, as the
+        // menu keeps them across post-backs: an item is saved as its name, text, flags, link, image and sub-items.
+        protected override object SaveViewState() { return new object[] { base.SaveViewState(), SaveItems(Items) }; }
+        protected override void LoadViewState(object state)
+        {
+            var s = state as object[];
+            if (s == null) { base.LoadViewState(state); return; }
+            base.LoadViewState(s[0]);
+            LoadItems(Items, (object[])s[1]);
+        }
+        static object[] SaveItems(MenuItemCollection items)
+        {
+            var list = new List<object>();
+            foreach (var i in items)
+                list.Add(new object[] { i.Name, i.Text, i.Visible, i.Enabled, i.ClientVisible, i.NavigateUrl, i.BeginGroup, i.Image.Url, i.ToolTip, SaveItems(i.Items) });
+            return list.ToArray();
+        }
+        static void LoadItems(MenuItemCollection items, object[] saved)
+        {
+            var kept = new List<MenuItem>(items);
+            items.Clear();
+            foreach (object[] s in saved)
+            {
+                var i = kept.Find(k => k.Name == (string)s[0] && (s[0] != null || k.Text == (string)s[1])) ?? new MenuItem((string)s[1], (string)s[0]);
+                kept.Remove(i);
+                i.Visible = (bool)s[2]; i.Enabled = (bool)s[3]; i.ClientVisible = (bool)s[4]; i.NavigateUrl = (string)s[5];
+                i.BeginGroup = (bool)s[6]; i.Image.Url = (string)s[7]; i.ToolTip = (string)s[8];
+                LoadItems(i.Items, (object[])s[9]);
+                items.Add(i);
+            }
+        }
     }
     public class MenuItemTemplateContainer : Control, INamingContainer { public MenuItemTemplateContainer(MenuItem item) { Item = item; } public MenuItem Item { get; } }
     public class ASPxMenu : ASPxMenuBase { }

@@ -90,7 +90,8 @@ namespace EvlaVia
         {
             try
             {
-                bool IncludeEForms = Convert.ToBoolean(clsSocket.WEBEFORM_KEY().Split(',')[1]);
+                string eFormKey = clsSocket.WEBEFORM_KEY();   // "false" when the file server refuses the licence
+                bool IncludeEForms = eFormKey != "false" && Convert.ToBoolean(eFormKey.Split(',')[1]);
 
                 DevExpress.Web.MenuItem TIAdmin = null;
 
