@@ -24,6 +24,9 @@ namespace EvlaVia
             var host = (ServiceHost)CreateServiceHost(service, baseAddresses);
             var binding = new WebHttpBinding { MaxReceivedMessageSize = 31457280 };
             host.AddServiceEndpoint(typeof(RESTMelranex.IMelranexAPI), binding, "");
+            // a sessionless web binding gets one service object per call (Mono's WCF would keep one for the channel,
+            // and the service's parameter lists, fields of it, would then grow from call to call)
+            host.Description.Behaviors.Find<ServiceBehaviorAttribute>().InstanceContextMode = InstanceContextMode.PerCall;
             host.Description.Behaviors.Add(new PlainErrors());
             return host;
         }
