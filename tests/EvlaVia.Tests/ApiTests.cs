@@ -60,5 +60,25 @@ namespace EvlaVia.Tests
             Assert.True(download.IsSuccessStatusCode);
             Assert.Equal("hello", download.Content.ReadAsStringAsync().Result);
         }
+
+        [Fact]
+        public void BehindATokenTheApiSearchesByNameAndListsAFoldersContents()
+        {
+            string token = Token();
+            string files = Get("SearchByName?TokenID=" + token + "&Name=offer&LookIn=Contracts&SearchFor=FILES");
+            Assert.Contains("<StatusCode>0</StatusCode>", files);
+            Assert.Contains("<FFID>FL00000001</FFID>", files);
+            Assert.DoesNotContain("<FFID>FD00000001</FFID>", files);
+
+            // a second search on the same service: its answer is its own, not the first one's
+            string folders = Get("SearchByName?TokenID=" + token + "&Name=contr&SearchFor=FOLDERS");
+            Assert.Contains("<FFID>FD00000001</FFID>", folders);
+            Assert.DoesNotContain("<FFID>FL00000001</FFID>", folders);
+
+            Assert.Contains("<FolderID>FD00000001</FolderID>", Get("GetFolderDetailsByLocation?TokenID=" + token + "&Location=Contracts"));
+            string contents = Get("GetFolderContents?TokenID=" + token + "&FolderID=FD00000001");
+            Assert.Contains("<StatusCode>0</StatusCode>", contents);
+            Assert.Contains("<FFID>FL00000001</FFID>", contents);
+        }
     }
 }
