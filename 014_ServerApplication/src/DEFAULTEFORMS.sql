@@ -86,3 +86,8 @@ GO
 -- 023 (NewCabinet, clsAudit): the default audit template AT00000000 with the events 015's Server Manager gives it.
 INSERT INTO AUDITTEMPLATE (AUDITTEMPID, AUDITFLG) VALUES ('AT00000000', '00000010000110111101001000000')
 GO
+-- 017/023: the web site's address ('-1' until the installer or the site settings store one) and the name of the
+-- external users' root node in the web client's tree; UPDATESERVERSETTINGS, which saves both, only rewrites a row.
+INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('WEBHOST', '-1')
+INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('EXTNODENAME', 'Document Vault')
+GO
