@@ -72,6 +72,10 @@ Directory.CreateDirectory(backup);
 foreach (var v in new[] { new[] { "schBackupLocation", backup }, new[] { "SPLITSCHBACKUP", "1" }, new[] { "bkSets", "-1" }, new[] { "backupflag", "manual" } })
     if (bkey.GetValue(v[0]) == null) bkey.SetValue(v[0], v[1]);
 bkey.Close();
+// The web manager's (017, brareRel) values its installer sets: "remember me" off, no remembered user.
+var wkey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"Software\Melranex\DVWeb");
+if (wkey.GetValue("RemPass") == null) { wkey.SetValue("RemPass", "False"); wkey.SetValue("UserID", ""); }
+wkey.Close();
 // The log folders the installer makes (the programs write DVServer_Log.log and DVClient_Log.log there).
 foreach (var f in new[] { System.Environment.SpecialFolder.CommonApplicationData, System.Environment.SpecialFolder.ApplicationData })
     try { System.IO.Directory.CreateDirectory(System.IO.Path.Combine(System.Environment.GetFolderPath(f), "Melranex")); } catch (System.Exception) { }

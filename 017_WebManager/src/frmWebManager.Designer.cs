@@ -216,7 +216,13 @@ namespace WebManager
             this.tpSite.Text = "Site Information";
             this.tcMain.TabPages.Add(this.tpSite);
             var flowtpSite = new System.Windows.Forms.FlowLayoutPanel { Dock = System.Windows.Forms.DockStyle.Fill, AutoScroll = true };
-            flowtpSite.Controls.AddRange(new System.Windows.Forms.Control[] { this.labelControl2, this.lblAppPool, this.labelControl3, this.lblSite, this.labelControl5, this.lblSiteLocation, this.labelControl1, this.lblPortNo, this.gcWeb, this.gcBinding, this.lblUrlTitle, this.lblUrl, this.txtSiteURL, this.lblPort, this.txtPort, this.btnSiteUrlEdit });
+            flowtpSite.Controls.AddRange(new System.Windows.Forms.Control[] { this.labelControl2, this.lblAppPool, this.labelControl3, this.lblSite, this.labelControl5, this.lblSiteLocation, this.labelControl1, this.lblPortNo, this.gcWeb, this.gcBinding, this.lblUrlTitle, this.lblUrl, this.pnlSiteUrl, this.lblPort, this.txtPort, this.btnSiteUrlEdit });
+            // the site URL is edited in its panel, unlocked by the edit button (its Tag EDIT, then SAVE)
+            this.txtSiteURL.Width = 300;
+            this.pnlSiteUrl.Controls.Add(this.txtSiteURL);
+            this.pnlSiteUrl.Size = new System.Drawing.Size(306, 26);
+            this.pnlSiteUrl.Enabled = false;
+            this.btnSiteUrlEdit.Tag = "EDIT";
             this.tpSite.Controls.Add(flowtpSite);
             this.tpAdvance.Tag = "ADVANCE";
             this.tpAdvance.Text = "Connected Users";
@@ -296,7 +302,7 @@ namespace WebManager
             this.btnImgBrowse.Text = "ImgBrowse";
             this.btnLogoApply.Text = "LogoApply";
             this.btnLogoCancel.Text = "LogoCancel";
-            this.btnSiteUrlEdit.Text = "SiteUrlEdit";
+            this.btnSiteUrlEdit.Text = Properties.Resources.button_editurl_caption_edit;
             this.btnRefreshUser.Text = "RefreshUser";
             this.btnFavBrowse.Text = "FavBrowse";
             this.btnExtNodeName.Text = "ExtNodeName";
