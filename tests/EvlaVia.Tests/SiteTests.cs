@@ -57,6 +57,15 @@ namespace EvlaVia.Tests
             Assert.Matches("<td[^>]*>Contracts</td>", root);
             string cabinet = Post("Main.aspx", root, new Dictionary<string, string> { { "__EVENTTARGET", "" }, { "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##" }, { "TreeMain", "FD00000001|0" } }).Content.ReadAsStringAsync().Result;
             Assert.Matches("<td[^>]*>offer.txt</td>", cabinet);
+            // the explorer finds the database objects its menus and grid read (else their errors come up as messages),
+            // and its menus keep their state over the post-backs: the admin's e-form item, its licence refused, stays hidden
+            foreach (string page in new[] { main, cabinet })
+            {
+                Assert.DoesNotContain("Could not find stored procedure", page);
+                Assert.DoesNotContain("is not a recognized built-in function", page);
+            }
+            Assert.DoesNotContain("data-item-name=\"TIEforms\"", main);
+            Assert.DoesNotContain("data-item-name=\"TIEforms\"", cabinet);
         }
     }
 }
