@@ -183,7 +183,7 @@ namespace DevExpress.Web
         public int ScrollToVisibleIndexOnClient { get; set; } = -1;
     }
 
-    public class ASPxGridView : ASPxGridBase, IPostBackEventHandler
+    public partial class ASPxGridView : ASPxGridBase, IPostBackEventHandler
     {
         readonly List<object> rows = new List<object>();
         readonly Dictionary<string, GridViewDataItemTemplateContainer> cells = new Dictionary<string, GridViewDataItemTemplateContainer>();

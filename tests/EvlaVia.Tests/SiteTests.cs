@@ -66,6 +66,9 @@ namespace EvlaVia.Tests
             }
             Assert.DoesNotContain("data-item-name=\"TIEforms\"", main);
             Assert.DoesNotContain("data-item-name=\"TIEforms\"", cabinet);
+            // a click on the file's row selects it; the grid still lists the cabinet's files
+            string selected = Post("Main.aspx", cabinet, new Dictionary<string, string> { { "__EVENTTARGET", "GrdMain" }, { "__EVENTARGUMENT", "SELECT|0" }, { "TreeMain", "FD00000001|0" } }).Content.ReadAsStringAsync().Result;
+            Assert.Matches("<td[^>]*>offer.txt</td>", selected);
         }
     }
 }

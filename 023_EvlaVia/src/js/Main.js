@@ -10,3 +10,6 @@ function SetImportToFolderID(folderID) { field('HdnImportToFolderID').value = fo
 // the tree is drawn again by the post-back that fills the grid with its focused folder
 function RefreshVirtualTree() { }
 function RefreshTreeFromProperty() { __doPostBack('', 'FillGrid_EXPLORERMODE##'); }
+// a grid row's hover image: the plain grid draws none
+function AddImage(row) { }
+function RemoveImage(row) { }

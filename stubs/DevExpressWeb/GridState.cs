@@ -1,0 +1,53 @@
+// Stand-in for DevExpress's ASPxGridView (continued): the grid keeps its columns in the view state and, on a post-back
+// that does not bind it, binds itself again before it renders (its DataBinding event hands it its data), as the grid
+// asks for its data when it needs it; the kept columns come back when the page has not made its columns again. Column
+// templates are made again by the page's binding.
+using System;
+using System.Collections.Generic;
+using System.Web.UI.WebControls;
+
+namespace DevExpress.Web
+{
+    public partial class ASPxGridView
+    {
+        bool boundThisRequest, handsData;
+        object[] savedColumns;
+        /// <summary>The page's handler that hands the grid its data (the grid binds itself only when it has one).</summary>
+        public new event EventHandler DataBinding { add { handsData = true; base.DataBinding += value; } remove { base.DataBinding -= value; } }
+        protected override void OnDataBinding(EventArgs e) { boundThisRequest = true; base.OnDataBinding(e); }
+        protected override void OnPreRender(EventArgs e)
+        {
+            base.OnPreRender(e);
+            if (savedColumns == null || boundThisRequest || !handsData) return;
+            if (Columns.Count == 0) RestoreColumns();   // unless the page made its columns again itself
+            DataBind();
+        }
+        protected override object SaveViewState()
+        {
+            var cols = new List<object>();
+            foreach (GridViewColumn c in Columns)
+                cols.Add(new object[] { c.GetType().AssemblyQualifiedName, c.FieldName, c.Caption, c.Name, c.Visible, c.VisibleIndex, c.Width.ToString(),
+                    (c as GridViewDataColumn)?.PropertiesEdit.DisplayFormatString });
+            return new object[] { base.SaveViewState(), cols.ToArray() };
+        }
+        protected override void LoadViewState(object state)
+        {
+            var s = state as object[];
+            if (s == null || s.Length != 2 || !(s[1] is object[])) { base.LoadViewState(state); return; }
+            base.LoadViewState(s[0]);
+            if (((object[])s[1]).Length > 0) savedColumns = (object[])s[1];
+        }
+        void RestoreColumns()
+        {
+            foreach (object[] c in savedColumns)
+            {
+                GridViewColumn col;
+                try { col = (GridViewColumn)Activator.CreateInstance(Type.GetType((string)c[0], true)); } catch (Exception) { continue; }   // a kind without a plain constructor
+                col.FieldName = (string)c[1]; col.Caption = (string)c[2]; col.Name = (string)c[3]; col.Visible = (bool)c[4];
+                col.VisibleIndex = (int)c[5]; col.Width = Unit.Parse((string)c[6]);
+                if (col is GridViewDataColumn d) d.PropertiesEdit.DisplayFormatString = (string)c[7];
+                Columns.Add(col);
+            }
+        }
+    }
+}
