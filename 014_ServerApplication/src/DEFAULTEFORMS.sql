@@ -86,6 +86,14 @@ GO
 -- 023 (NewCabinet, clsAudit): the default audit template AT00000000 with the events 015's Server Manager gives it.
 INSERT INTO AUDITTEMPLATE (AUDITTEMPID, AUDITFLG) VALUES ('AT00000000', '00000010000110111101001000000')
 GO
+-- 023: the everyone group: NewUser puts each new user in it ("blnaddevryonegroup"), a new workflow's initiators
+-- start with it (WFNewWorkflow), Users_Groups and NewGroup keep it from being deleted or listed.
+INSERT INTO GROUPMASTER (GROUPID, GROUPNAME) VALUES ('GR0000', 'Everyone')
+
+GO
+-- 023 (ProfileSearch): the profile the profile search last used, at first none ("PF-999", any profile).
+INSERT INTO USER_SETTINGS (USERID, TAGCODE, DEFAULTVALUE, CURRENTVALUE) VALUES
+('UR0000', 'Advance_Search_Profile_Value', 'PF-999', NULL), ('UR0001', 'Advance_Search_Profile_Value', 'PF-999', 'PF-999')
 -- 017/023: the web site's address ('-1' until the installer or the site settings store one) and the name of the
 -- external users' root node in the web client's tree; UPDATESERVERSETTINGS, which saves both, only rewrites a row.
 INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('WEBHOST', '-1')

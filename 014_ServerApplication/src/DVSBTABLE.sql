@@ -1709,6 +1709,68 @@ ALTER TABLE WFINSTANCEMASTER ADD INSTANCELOCKBY NVARCHAR(MAX) NULL
 GO
 ALTER TABLE WFINSTANCEMASTER ADD INSTANCEVIEWBY NVARCHAR(MAX) NULL
 GO
+-- 023 EvlaVia: a folder template's folders (FTID the template, FOLDERHEADER NULL at its top) and the folders made from
+-- one (NewFolder reads the template a cabinet is restricted to; the property form shows a folder's template).
+CREATE TABLE FOLDERTEMPLATESTRUCTURE (
+    FILEFOLDERID VARCHAR(10) NOT NULL PRIMARY KEY,
+    FTID VARCHAR(10) NOT NULL,
+    FOLDERHEADER VARCHAR(10) NULL,
+    FILEFOLDERNAME NVARCHAR(255) NULL,
+    FOLDERDESC NVARCHAR(MAX) NULL,
+    NOTES NVARCHAR(MAX) NULL,
+    ACTUALICON INT NULL,
+    ICONID INT NULL,
+    PROFID VARCHAR(6) NULL,
+    PROFILEID VARCHAR(10) NULL,
+    SECURITYID VARCHAR(10) NULL,
+    AUDITID VARCHAR(10) NULL,
+    AUDITINHERIT BIT NOT NULL DEFAULT 1,
+    APPLYPARENTPROFILE BIT NOT NULL DEFAULT 0,
+    APPLYPARENTSECURITY BIT NOT NULL DEFAULT 0,
+    APPLYPARENTAUDIT BIT NOT NULL DEFAULT 0,
+    RESTRICTIONID VARCHAR(10) NULL,
+    RESTRICTIONICONID INT NULL
+)
+GO
+CREATE TABLE FOLDERTEMPLATEASSIGN (
+    FILEFOLDERID VARCHAR(10) NOT NULL,
+    FILEFOLDERTEMPLATEID VARCHAR(10) NOT NULL
+)
+GO
+-- 023 EvlaVia: a document's extension (the property form's General tab reads it with the document's type).
+ALTER TABLE CONTAINER ADD DOCUMENTEXTENSION NVARCHAR(50) NULL
+GO
+-- The profiles a profile template (TEMPLATEMASTER TEMPTYPE PF, a folder's FOLDERSTRUCTURE.PROFILEID) offers, one of them
+-- the default (the web client's import and property pages, 014's capture rules, 015, 056).
+CREATE TABLE PROFILETEMPLATE (
+    PROFTEMPID VARCHAR(10) NOT NULL,
+    PROFILEID VARCHAR(6) NOT NULL,
+    DEFAULTPROFILE BIT NOT NULL DEFAULT 0
+)
+GO
+-- 023 EvlaVia: the hash of a document's content (NEWFILE's HASHCODEB), by which ImportFileEx finds a document already stored.
+ALTER TABLE CONTAINER ADD HASHCODEB VARBINARY(MAX) NULL
+GO
+-- 023 EvlaVia (the property form's Security tab): the owner a folder gives the items made in it (its ownership override).
+CREATE TABLE FILEFOLDEROWNER (
+    FOLDERID VARCHAR(10) NOT NULL,
+    OWNERID CHAR(6) NOT NULL
+)
+GO
+-- 023 EvlaVia (the property form's Alerts tab, ClsAlert): a user's e-mail alert on a file or folder: the events it
+-- sends (ALERTFLG, one digit an event) and the address; its name and frequency are its EMAILALERTFREQUENCY row.
+CREATE TABLE EMAILALERTSETTINGS (
+    EMAILALERTID VARCHAR(10) NOT NULL,
+    USERID CHAR(6) NOT NULL,
+    FILEFOLDERID VARCHAR(10) NOT NULL,
+    ALERTFLG VARCHAR(50) NULL,
+    USEREMAIL NVARCHAR(MAX) NULL
+)
+GO
+-- 023 EvlaVia (the property form's Sections tab, ClsSection.FillSection): a section's description and colour number.
+ALTER TABLE SECTION ADD SECDESCRIPTION NVARCHAR(MAX) NULL
+GO
+ALTER TABLE SECTION ADD SECCOLOR INT NULL
 -- A kept version's note (023's version notes and its REST API's text search read and write it).
 ALTER TABLE FILEVERSION ADD VERSIONNOTE NVARCHAR(MAX) NULL
 GO
