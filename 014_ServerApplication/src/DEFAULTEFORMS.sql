@@ -94,6 +94,7 @@ GO
 -- 023 (ProfileSearch): the profile the profile search last used, at first none ("PF-999", any profile).
 INSERT INTO USER_SETTINGS (USERID, TAGCODE, DEFAULTVALUE, CURRENTVALUE) VALUES
 ('UR0000', 'Advance_Search_Profile_Value', 'PF-999', NULL), ('UR0001', 'Advance_Search_Profile_Value', 'PF-999', 'PF-999')
+GO
 -- 017/023: the web site's address ('-1' until the installer or the site settings store one) and the name of the
 -- external users' root node in the web client's tree; UPDATESERVERSETTINGS, which saves both, only rewrites a row.
 INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('WEBHOST', '-1')

@@ -3103,6 +3103,8 @@ BEGIN
     END
     SELECT M.WFNAME, I.CURRENTSTEPNAME AS STEPNAME FROM WFINSTANCEMASTER I INNER JOIN WFMASTER M ON M.WFID = I.WFID
     WHERE I.INSTANCEID = ISNULL(@WFINSTANCEID, -1)
+END
+GO
 -- ==== 023 EvlaVia: the REST API's searches and the web client's e-form menus ====
 
 -- STRSEARCH is the statement a REST API search builds: an INSERT of the found files or folders into #MYTABLESEARCH.
