@@ -111,7 +111,7 @@ namespace WebManager.Tests
         }
 
         [Fact]
-        public void A_site_setting_is_saved_to_SERVERSETTINGS_and_the_session_timeout_to_web_config()
+        public void Site_settings_are_saved_to_SERVERSETTINGS_and_the_session_timeout_to_web_config()
         {
             var f = Open();
             using (new Boxes())
@@ -120,8 +120,16 @@ namespace WebManager.Tests
                 R.Call(f, "btnExtNodeName_Click", f, EventArgs.Empty);
                 R.Get<DevExpress.XtraEditors.SpinEdit>(f, "spSession").Value = 45;
             }
+            using (new Boxes(DialogResult.Yes))
+            {
+                // the site URL: Edit unlocks its box, Save (answered Yes) stores it
+                R.Call(f, "btnSiteUrlEdit_Click", f, EventArgs.Empty);
+                R.Get<DevExpress.XtraEditors.TextEdit>(f, "txtSiteURL").Text = "http://127.0.0.1:8080/";
+                R.Call(f, "btnSiteUrlEdit_Click", f, EventArgs.Empty);
+            }
             f.Close();
             Assert.Equal("Outside", fx.Scalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='EXTNODENAME'"));
+            Assert.Equal("http://127.0.0.1:8080/", fx.Scalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='WEBHOST'"));
             Assert.Contains("timeout=\"45\"", File.ReadAllText(Path.Combine(fx.AppDir, "Web.config")));
         }
 
