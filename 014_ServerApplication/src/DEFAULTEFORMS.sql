@@ -100,3 +100,8 @@ GO
 INSERT INTO USER_SETTINGS (USERID, TAGCODE, DEFAULTVALUE, CURRENTVALUE) VALUES
 ('UR0000', 'SignatureReqNotifyAllUsers', 'false', NULL), ('UR0001', 'SignatureReqNotifyAllUsers', 'false', 'false')
 GO
+-- 017/023: the web site's address ('-1' until the installer or the site settings store one) and the name of the
+-- external users' root node in the web client's tree; UPDATESERVERSETTINGS, which saves both, only rewrites a row.
+INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('WEBHOST', '-1')
+INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('EXTNODENAME', 'Document Vault')
+GO

@@ -1806,3 +1806,6 @@ CREATE TABLE TASKMEMBER (
     MEMBERID CHAR(6) NOT NULL
 )
 GO
+-- A kept version's note (023's version notes and its REST API's text search read and write it).
+ALTER TABLE FILEVERSION ADD VERSIONNOTE NVARCHAR(MAX) NULL
+GO
