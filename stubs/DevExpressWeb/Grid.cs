@@ -437,14 +437,6 @@ namespace DevExpress.Web
         public event EventHandler<DevExpress.Web.Data.ASPxDataDeletingEventArgs> RowDeleting;
         public event EventHandler<DevExpress.Web.Data.ASPxDataDeletedEventArgs> RowDeleted;
         protected override void OnInit(EventArgs e) { base.OnInit(e); CustomCallback += EditCommand; }
-        protected override void OnPreRender(EventArgs e) { base.OnPreRender(e); if (IsEditing) EnsureEditForm(); }
-        protected override object SaveViewState() { return new Pair(base.SaveViewState(), EditingRowVisibleIndex); }
-        protected override void LoadViewState(object savedState)
-        {
-            var p = savedState as Pair;
-            base.LoadViewState(p == null ? savedState : p.First);
-            if (p != null && p.Second is int i && i >= 0) StartEdit(i);
-        }
         void EnsureEditForm()
         {
             if (editForm != null || Templates.EditForm == null) return;
