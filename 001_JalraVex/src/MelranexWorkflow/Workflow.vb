@@ -496,6 +496,9 @@ Namespace MelranexWorkflow
                 InitiateDate = Now
                 InitiatedBy_Log = TriggeredBy
                 SaveObject("WFINSTANCEMASTER", "InstanceID", Me, GetType(IWFinstanceMaster), SaveMode.Insert)
+                ' the log the history pages and reports read (WFINSTANCEMASTER_LOG)
+                Execute("INSERT INTO WFINSTANCEMASTER_LOG (INSTANCEID,WFID,WFNAME,DOCIDS,DOCNAMES,MANAGERS,WATCHERS,TRIGGERTYPE,TRIGGEREDBY,INITIATEDATE,COMMENTS) VALUES (@I,@W,@N,@D,@DN,@M,@WA,@T,@B,@DT,@C)",
+                        "I", InstanceID, "W", WFID, "N", WFname_Log, "D", DocIDs, "DN", DocNames_Log, "M", Managers, "WA", Watchers, "T", TriggerType, "B", TriggeredBy, "DT", InitiateDate, "C", Comments)
                 Dim objDetails As New WFinstanceDetails With {
                     .ProcessID = ProcessID, .InstanceID = InstanceID, .StepID = CurrentStep, .StepName_Log = objStep.STEPNAME,
                     .StepInstructions_Log = objStep.STEPINSTRUCTIONS, .AssignedDate = Now, .DueDate = Now.AddDays(objStep.DUEBY),
@@ -514,6 +517,7 @@ Namespace MelranexWorkflow
             Try
                 Execute("UPDATE WFINSTANCEMASTER SET CANCELLED=1,CANCELLEDDATE=GETDATE(),CANCELLATIONTYPE=@TYPE,CANCELLEDBY=@BY,COMMENTS=@COMMENTS WHERE INSTANCEID=@ID",
                         "TYPE", CancellationType, "BY", CancelledBy, "COMMENTS", Comments, "ID", InstanceID)
+                Execute("UPDATE WFINSTANCEMASTER_LOG SET CANCELLED=1,CANCELLEDDATE=GETDATE(),CANCELLEDBY=@BY WHERE INSTANCEID=@ID", "BY", CancelledBy, "ID", InstanceID)
                 Cancelled = True
                 Return True
             Catch ex As Exception
@@ -652,6 +656,7 @@ Namespace MelranexWorkflow
                 If objTrans.COMPLETESWF OrElse (objTrans.MOVESTOSTEP & "") = "" Then
                     Execute("UPDATE WFINSTANCEMASTER SET COMPLETED=1,COMPLETEDDATE=GETDATE(),COMPLETIONTYPE=@TYPE,COMPLETEDBY=@BY WHERE INSTANCEID=@I",
                             "TYPE", CompletionType, "BY", ActionBy, "I", InstanceID)
+                    Execute("UPDATE WFINSTANCEMASTER_LOG SET COMPLETED=1,COMPLETEDDATE=GETDATE(),COMPLETEDBY=@BY WHERE INSTANCEID=@I", "BY", ActionBy, "I", InstanceID)
                 Else
                     Dim objNext As New WFSteps(objTrans.MOVESTOSTEP)
                     Dim objDetails As New WFinstanceDetails With {
