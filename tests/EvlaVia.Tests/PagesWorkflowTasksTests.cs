@@ -1,0 +1,119 @@
+using System.Collections.Generic;
+using System.Net;
+using System.Net.Http;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>The workflow pages opened on a running workflow: delegating its step, its history and all its
+    /// comments, its documents.</summary>
+    [Collection("site")]
+    public class PagesWorkflowTasksTests
+    {
+        readonly SiteFixture site;
+        readonly HttpClient http;
+        public PagesWorkflowTasksTests(SiteFixture site)
+        {
+            this.site = site;
+            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer(), AllowAutoRedirect = false }) { Timeout = System.TimeSpan.FromMinutes(5) };
+            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
+        }
+
+        object Sql(string sql)
+        {
+            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
+            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
+            {
+                c.Open();
+                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
+            }
+        }
+
+        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
+
+        string Get(string page) { return http.GetStringAsync(site.Url + page).Result; }
+
+        string Post(string page, string html, Dictionary<string, string> values)
+        {
+            foreach (Match m in Regex.Matches(html, "<input type=\"hidden\" id=\"[^\"]*\" name=\"([^\"]*)\" value=\"([^\"]*)\""))
+                if (!values.ContainsKey(m.Groups[1].Value)) values[m.Groups[1].Value] = WebUtility.HtmlDecode(m.Groups[2].Value);
+            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
+            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
+            return WebUtility.HtmlDecode(http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result);
+        }
+
+        /// <summary>ADMIN logs in, opens the explorer and starts the one-step workflow wfid on offer.txt with a comment
+        /// (WFInitiate's "COMMIT"); the new instance's id.</summary>
+        string Start(string wfid, string stepid, string transid)
+        {
+            string page0 = Get("Default.aspx");
+            Post("Default.aspx", page0, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
+            Get("Main.aspx");   // the explorer opens the workflow library's connection
+            Sql("UPDATE USERMASTER SET FULLNAME = 'Site Administrator' WHERE USERID = 'UR0001'");
+            if (Sql("SELECT COUNT(*) FROM USERMASTER WHERE USERID = 'UR0011'").ToString() == "0")
+                Sql("INSERT INTO USERMASTER (USERID, USERNAME, FULLNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR0011', 'REVIEWER', 'Rita Reviewer', PASSWARD, '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            Sql("INSERT INTO WFMASTER (WFID, WFNAME, WFDESC, CREATEDBY, MANAGERS, WATCHERS) VALUES ('" + wfid + "', 'Check " + wfid + "', '', 'UR0001', 'UR0001', '')");
+            Sql("INSERT INTO WFSTEPS (STEPID, WFID, ORDERNO, STEPNAME, STEPINSTRUCTIONS, PARTICIPANTS, DUEBY, REFDOCIDS) VALUES ('" + stepid + "', '" + wfid + "', 1, 'Check it', 'Check the offer', 'UR0001', 2, '')");
+            string page = "WFInitiate.aspx?WFID=" + wfid + "&DOCID=FL00000001";
+            string started = Post(page, Get(page), new Dictionary<string, string> { { "__EVENTARGUMENT", "COMMIT" }, { "txtComments", "Please check " + wfid } });
+            Assert.Contains("parent.update_cabinet();", started);
+            Sql("INSERT INTO WFSTEPTRANSITIONS (TRANSID, STEPID, ORDERNO, ACTIONNAME, COMPLETESWF, MOVESTOSTEP) VALUES ('" + transid + "', '" + stepid + "', 1, 'Checked', 1, '')");
+            return Sql("SELECT INSTANCEID FROM WFINSTANCEMASTER WHERE WFID = '" + wfid + "'").ToString();
+        }
+
+        [Fact]
+        public void AParticipantDelegatesTheStepToAnotherUser()
+        {
+            string instance = Start("WF00000911", "ST00000911", "TR00000911");
+            string page = "WFDelegateTask.aspx?WFINSID=" + instance;
+            string form = Get(page);
+            Assert.Contains("Rita Reviewer", form);                 // the users and groups offered
+            string done = Post(page, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "COMMIT" }, { "drpUser", "UR0011" } });
+            Assert.Contains("HideProcessWindow(); RefreshWFList();", done);
+            Assert.Equal("UR0011", Sql("SELECT DELEGATEDTO FROM WFINSTANCEDETAILS WHERE INSTANCEID = " + instance).ToString().Trim());
+            Assert.Equal("UR0001", Sql("SELECT DELEGATEDBY FROM WFINSTANCEDETAILS WHERE INSTANCEID = " + instance).ToString().Trim());
+        }
+
+        [Fact]
+        public void ADocumentsWorkflowHistoryAndAllItsCommentsAreShown()
+        {
+            string instance = Start("WF00000912", "ST00000912", "TR00000912");
+            string process = "WFProcess.aspx?WFID=" + instance + "&TREETAG=WFLOWATM";
+            Post(process, Get(process), new Dictionary<string, string> { { "__EVENTARGUMENT", "COMMIT##TR00000912##" }, { "txtComment", "Checked twice" } });
+            // the history of offer.txt as the explorer opens it for a document: its workflows offered, the latest shown
+            string history = WebUtility.HtmlDecode(Get("WF_WorkFlowHistory.aspx?INSTANCEID=-1&FILEID=FL00000001&FILENAME=offer.txt"));
+            Assert.Contains(">offer.txt<", history);
+            Assert.Contains("Check WF00000912 [", history);           // the workflow among the document's workflows
+            Assert.Contains(">Check it<", history);                   // its step
+            Assert.Contains("Completed", history);                    // its status (the taken transition completes it)
+            string comments = WebUtility.HtmlDecode(Get("WFAllComents.aspx?WFINSID=" + instance));
+            Assert.Contains(">Please check WF00000912<", comments);   // the comment it was started with
+            Assert.Contains(">Checked twice<", comments);             // the comment of the step's action
+            Assert.True(comments.IndexOf("Please check WF00000912") < comments.IndexOf("Checked twice"));
+        }
+
+        [Fact]
+        public void AWorkflowsDocumentsAreListed()
+        {
+            string instance = Start("WF00000913", "ST00000913", "TR00000913");
+            string docs = WebUtility.HtmlDecode(Get("WFDocsList.aspx?INSTANCEID=" + instance + "&FILEID=FL00000001&FILENAME=offer.txt"));
+            Assert.Contains("Check WF00000913 [", docs);              // the workflow
+            Assert.Contains(">offer.txt<", docs);                     // its document
+        }
+
+        [Fact]
+        public void TheDelegatingUserIsNotOfferedAndAStepOfAnotherInstanceIsNotTouched()
+        {
+            string first = Start("WF00000914", "ST00000914", "TR00000914");
+            string second = Start("WF00000915", "ST00000915", "TR00000915");
+            string page = "WFDelegateTask.aspx?WFINSID=" + second;
+            string form = Get(page);
+            Assert.DoesNotContain("value=\"UR0001\"", form);           // the user himself is left out of the list
+            Assert.Contains("value=\"GR0001\"", form);                 // groups are offered
+            Post(page, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "COMMIT" }, { "drpUser", "GR0001" } });
+            Assert.Equal("GR0001", Sql("SELECT DELEGATEDTO FROM WFINSTANCEDETAILS WHERE INSTANCEID = " + second).ToString().Trim());
+            Assert.Equal("", Sql("SELECT ISNULL(DELEGATEDTO, '') FROM WFINSTANCEDETAILS WHERE INSTANCEID = " + first).ToString());
+        }
+    }
+}
