@@ -5,7 +5,11 @@
      watchers and first step's participants; the post-back "COMMIT" starts it (WFInstance.InitiateWorkflow). --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
-<head runat="server"><title>Start workflow</title><link rel="stylesheet" href="css/site.css" /></head>
+<head runat="server"><title>Start workflow</title><link rel="stylesheet" href="css/site.css" />
+<script type="text/javascript">
+  // Start posts "COMMIT"; the code-behind then refreshes the explorer around the page (parent.update_cabinet)
+  function update_cabinet() { document.forms[0].style.display = 'none'; document.body.appendChild(document.createTextNode('The workflow is started.')); }
+</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
@@ -38,7 +42,7 @@
   </ContentTemplate></asp:UpdatePanel>
   <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" />
   <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional" OnUnload="UpdatePanel1_Unload"><ContentTemplate>
-    <dx:ASPxButton ID="btnOk" runat="server" Text="Start" AutoPostBack="false" />
+    <dx:ASPxButton ID="btnOk" runat="server" Text="Start" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ __doPostBack('', 'COMMIT'); }" />
   </ContentTemplate></asp:UpdatePanel>
   <dx:ASPxPopupControl ID="WinDocBrowser" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
 </form>

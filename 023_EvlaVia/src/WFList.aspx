@@ -4,12 +4,22 @@
      callback of callbackMain (WF_CREATEWORKFLOWBYID); "REFRESHGRID" posts back after a change. --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
-<head runat="server"><title>Workflows</title><link rel="stylesheet" href="css/site.css" /></head>
+<head runat="server"><title>Workflows</title><link rel="stylesheet" href="css/site.css" />
+<script type="text/javascript">
+  function HideProcessWindow() { }
+  function OpenWorkflow(mode) {
+    var i = GrdMain.GetFocusedRowIndex();
+    if (mode == 'E' && i < 0) { alert('Select a workflow.'); return; }
+    _GeneralWindowWFList.SetContentUrl('WFNewWorkflow.aspx?MODE=' + mode + (mode == 'E' ? '&WFID=' + GrdMain.GetRowKey(i) : ''));
+    _GeneralWindowWFList.Show();
+  }
+  function CloseWorkflowPage(r) { _GeneralWindowWFList.Hide(); if (r != 'F') __doPostBack('', 'REFRESHGRID'); }
+</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
-  <dx:ASPxMenu ID="mnuNewWF" runat="server"><Items><dx:MenuItem Name="TINEWDESIGNER" Text="New (designer)" /><dx:MenuItem Name="TINEWMANUAL" Text="New" /></Items></dx:ASPxMenu>
-  <dx:ASPxMenu ID="mnuEditWF" runat="server"><Items><dx:MenuItem Name="EditWF" Text="Edit" /></Items></dx:ASPxMenu>
+  <dx:ASPxMenu ID="mnuNewWF" runat="server" ClientSideEvents-ItemClick="function(s,e){ OpenWorkflow('N'); }"><Items><dx:MenuItem Name="TINEWDESIGNER" Text="New (designer)" /><dx:MenuItem Name="TINEWMANUAL" Text="New" /></Items></dx:ASPxMenu>
+  <dx:ASPxMenu ID="mnuEditWF" runat="server" ClientSideEvents-ItemClick="function(s,e){ OpenWorkflow('E'); }"><Items><dx:MenuItem Name="EditWF" Text="Edit" /></Items></dx:ASPxMenu>
   <dx:ASPxMenu ID="mnuDeleteWF" runat="server"><Items><dx:MenuItem Name="TIDelete" Text="Delete" /></Items></dx:ASPxMenu>
   <dx:ASPxMenu ID="mnuCrCopy" runat="server"><Items><dx:MenuItem Name="TICrCopy" Text="Create copy" /></Items></dx:ASPxMenu>
   <dx:ASPxMenu ID="mnuClose" runat="server"><Items><dx:MenuItem Name="Close" Text="Close" /></Items></dx:ASPxMenu>
@@ -25,6 +35,7 @@
     </ContentTemplate></asp:UpdatePanel>
   </dx:ASPxCallbackPanel>
   <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl3" runat="server" /></dx:ASPxPopupControl>
+  <dx:ASPxPopupControl ID="GeneralWindowWFList" runat="server" ClientInstanceName="_GeneralWindowWFList" HeaderText="Workflow" />
   <dx:ASPxPopupControl ID="WinMessage" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl9" runat="server" /></dx:ASPxPopupControl>
 </form>
 </body>

@@ -8,7 +8,26 @@
      in the workflow (cp_ALERT "SUCCESS"), "SAVESTEP##" then closes the page. --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
-<head runat="server"><title>Step</title><link rel="stylesheet" href="css/site.css" /></head>
+<head runat="server"><title>Step</title><link rel="stylesheet" href="css/site.css" />
+<script type="text/javascript">
+  // the page's buttons post the post-backs the code-behind handles; its windows hold WFNewTransition and the user picker
+  function HideProcessWindow() { }
+  function BrowseUsers(openFor) {
+    _WinDocBrowser.SetContentUrl('AddWFUser.aspx?OPENFOR=' + openFor + '&SHOWUSER=true&ONLYUSERS=true&ITEMLIST=');
+    _WinDocBrowser.Show();
+  }
+  function BrowseFor(list) { var f = { AttachParticipants: 'STEPPARTICIPANTS', AttachToBefore: 'BEFORE', AttachToAfter: 'AFTER' }[list]; if (f) BrowseUsers(f); }
+  function SelectedTrans() { var i = GrdTrans.GetFocusedRowIndex(); return i < 0 ? null : GrdTrans.GetRowKey(i); }
+  function OpenTrans(mode) {
+    var id = SelectedTrans();
+    if (mode == 'E' && !id) { alert('Select a transition.'); return; }
+    _GeneralWindowWFNewStep.SetContentUrl('WFNewTransition.aspx?MODE=' + mode + (mode == 'E' ? '&TRANSID=' + id : ''));
+    _GeneralWindowWFNewStep.Show();
+  }
+  function CloseTransPage(r) { _GeneralWindowWFNewStep.Hide(); if (r == 'T') __doPostBack('', 'SAVETRANS'); }
+  function CloseStepPage(r) { if (parent != window && parent.CloseStepPage) parent.CloseStepPage(r); }
+  function StepSaved(s, e) { if (cmdNext.cp_ALERT == 'SUCCESS') __doPostBack('', 'SAVESTEP##'); else if (cmdNext.cp_ALERT) alert(cmdNext.cp_ALERT); }
+</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
@@ -31,7 +50,7 @@
   </ContentTemplate></asp:UpdatePanel>
   <dx:ASPxLabel ID="ASPxLabel8" runat="server" Text="Transitions" />
   <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional" OnUnload="UP_Unload"><ContentTemplate>
-    <dx:ASPxGridView ID="GrdTrans" runat="server" KeyFieldName="TRANSID" OnDataBinding="GrdTrans_DataBinding">
+    <dx:ASPxGridView ID="GrdTrans" runat="server" ClientInstanceName="GrdTrans" KeyFieldName="TRANSID" OnDataBinding="GrdTrans_DataBinding">
       <Columns>
         <dx:GridViewDataTextColumn FieldName="ORDERNO" Caption="#" />
         <dx:GridViewDataTextColumn FieldName="ACTIONNAME" Caption="Action" />
@@ -41,9 +60,9 @@
     </dx:ASPxGridView>
     <dx:ASPxButton ID="cmdUp" runat="server" Text="Up" AutoPostBack="false" />
     <dx:ASPxButton ID="cmdDown" runat="server" Text="Down" AutoPostBack="false" />
-    <dx:ASPxButton ID="btnNewTrans" runat="server" Text="New transition" AutoPostBack="false" />
-    <dx:ASPxButton ID="btnEditTrans" runat="server" Text="Edit transition" AutoPostBack="false" />
-    <dx:ASPxButton ID="btnDelTrans" runat="server" Text="Delete transition" AutoPostBack="false" />
+    <dx:ASPxButton ID="btnNewTrans" runat="server" Text="New transition" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ OpenTrans('N'); }" />
+    <dx:ASPxButton ID="btnEditTrans" runat="server" Text="Edit transition" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ OpenTrans('E'); }" />
+    <dx:ASPxButton ID="btnDelTrans" runat="server" Text="Delete transition" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ if (SelectedTrans()) __doPostBack('', 'DELETETRANS##' + SelectedTrans()); }" />
   </ContentTemplate></asp:UpdatePanel>
   <dx:ASPxLabel ID="ASPxLabel26" runat="server" Text="Automatic transition" />
   <dx:ASPxCheckBox ID="chkEnableAutomaicTransition" runat="server" Text="Enable" />
@@ -82,14 +101,15 @@
   </ContentTemplate></asp:UpdatePanel>
   <dx:ASPxLabel ID="ASPxLabel24" runat="server" />
   <dx:ASPxButton ID="cmdPrevious" runat="server" Text="Previous" AutoPostBack="false" />
-  <dx:ASPxCallbackPanel ID="ASPxCallbackPanel1" runat="server" OnCallback="ASPxCallbackPanel1_Callback">
+  <dx:ASPxCallbackPanel ID="ASPxCallbackPanel1" runat="server" ClientInstanceName="ASPxCallbackPanel1" OnCallback="ASPxCallbackPanel1_Callback" ClientSideEvents-EndCallback="StepSaved">
     <asp:UpdatePanel ID="UpdatePanel2" runat="server" UpdateMode="Conditional" OnUnload="UP_Unload"><ContentTemplate>
-      <dx:ASPxButton ID="cmdNext" runat="server" Text="Save" AutoPostBack="false" />
+      <dx:ASPxButton ID="cmdNext" runat="server" ClientInstanceName="cmdNext" Text="Save" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ ASPxCallbackPanel1.PerformCallback(''); }" />
     </ContentTemplate></asp:UpdatePanel>
   </dx:ASPxCallbackPanel>
-  <dx:ASPxButton ID="cmdCancel" runat="server" Text="Cancel" AutoPostBack="false" />
+  <dx:ASPxButton ID="cmdCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ CloseStepPage('F'); }" />
   <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl3" runat="server" /></dx:ASPxPopupControl>
-  <dx:ASPxPopupControl ID="WinDocBrowser" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
+  <dx:ASPxPopupControl ID="GeneralWindowWFNewStep" runat="server" ClientInstanceName="_GeneralWindowWFNewStep" HeaderText="Transition" />
+  <dx:ASPxPopupControl ID="WinDocBrowser" runat="server" ClientInstanceName="_WinDocBrowser"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
 </form>
 </body>
 </html>

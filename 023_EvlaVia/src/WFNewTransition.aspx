@@ -7,7 +7,12 @@
      "SAVETRANS" checks it and adds it to the step. --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
-<head runat="server"><title>Transition</title><link rel="stylesheet" href="css/site.css" /></head>
+<head runat="server"><title>Transition</title><link rel="stylesheet" href="css/site.css" />
+<script type="text/javascript">
+  // Save posts "SAVETRANS"; the code-behind answers CloseTransPage('T') when the transition is kept
+  function HideProcessWindow() { }
+  function CloseTransPage(r) { if (parent != window && parent.CloseTransPage) parent.CloseTransPage(r); }
+</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
@@ -46,8 +51,8 @@
   </ContentTemplate></asp:UpdatePanel>
   <asp:UpdatePanel ID="UpdatePanel3" runat="server" UpdateMode="Conditional" OnUnload="UP_Unload"><ContentTemplate>
     <dx:ASPxLabel ID="ASPxLabel24" runat="server" />
-    <dx:ASPxButton ID="btnSave" runat="server" Text="Save" AutoPostBack="false" />
-    <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" />
+    <dx:ASPxButton ID="btnSave" runat="server" Text="Save" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ __doPostBack('', 'SAVETRANS'); }" />
+    <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ CloseTransPage('F'); }" />
   </ContentTemplate></asp:UpdatePanel>
   <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl3" runat="server" /></dx:ASPxPopupControl>
   <dx:ASPxPopupControl ID="WinDocBrowser" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>

@@ -8,7 +8,29 @@
      WFNewStep), "MOVESTEPUP/DOWN", "DELETESTEP", "SAVEWORKFLOW" (checks and saves it). --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
-<head runat="server"><title>Workflow</title><link rel="stylesheet" href="css/site.css" /></head>
+<head runat="server"><title>Workflow</title><link rel="stylesheet" href="css/site.css" />
+<script type="text/javascript">
+  // the page's buttons post the post-backs the code-behind handles; its step window holds WFNewStep
+  function HideProcessWindow() { }
+  function BrowseUsers(openFor) {
+    _WinDocBrowser.SetContentUrl('AddWFUser.aspx?OPENFOR=' + openFor + '&SHOWUSER=true&ONLYUSERS=true&ITEMLIST=');
+    _WinDocBrowser.Show();
+  }
+  function BrowseFor(list) { var f = { AttachInitiators: 'INITIATORS', AttachManagers: 'MANAGERS', AttachWatchers: 'WATCHERS' }[list]; if (f) BrowseUsers(f); }
+  function SelectedStep() { var i = GrdStep.GetFocusedRowIndex(); return i < 0 ? null : GrdStep.GetRowKey(i); }
+  function OpenStep(mode) {
+    var id = SelectedStep();
+    if (mode == 'E' && !id) { alert('Select a step.'); return; }
+    _GeneralWindowNewWorkflow.SetContentUrl('WFNewStep.aspx?MODE=' + mode + (mode == 'E' ? '&STEPID=' + id : ''));
+    _GeneralWindowNewWorkflow.Show();
+  }
+  function StepAction(arg) { if (!SelectedStep()) { alert('Select a step.'); return; } __doPostBack('', arg + '##' + SelectedStep()); }
+  function CloseStepPage(r) { _GeneralWindowNewWorkflow.Hide(); if (r == 'T') __doPostBack('', 'SAVESTEP'); }
+  function CloseWorkflowPage(r) { if (parent != window && parent.CloseWorkflowPage) parent.CloseWorkflowPage(r); else if (r != 'F') alert('The workflow is saved.'); }
+  function ConfirmValidate(reason) {
+    if (confirm('The workflow is not complete (' + reason.replace(/\u2660/g, ': ') + ').\nSave it anyway, marked as not valid?')) __doPostBack('', 'COMMIT');
+  }
+</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
@@ -22,12 +44,12 @@
     <dx:ASPxPanel ID="pnlOneLine" runat="server">
       <dx:ASPxLabel ID="ASPxLabel2" runat="server" Text="Type the names of the steps, separated by commas" />
       <dx:ASPxLabel ID="ASPxLabel6" runat="server" /> <dx:ASPxLabel ID="ASPxLabel4" runat="server" />
-      <dx:ASPxTextBox ID="txtOneLineSteps" runat="server" />
-      <dx:ASPxButton ID="btnCreate" runat="server" Text="Create" AutoPostBack="false" />
+      <dx:ASPxTextBox ID="txtOneLineSteps" runat="server" ClientInstanceName="txtOneLineSteps" />
+      <dx:ASPxButton ID="btnCreate" runat="server" Text="Create" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ __doPostBack('', 'CREATESTEPS##' + txtOneLineSteps.GetText()); }" />
       <dx:ASPxButton ID="btnHide" runat="server" Text="Hide" AutoPostBack="false" />
     </dx:ASPxPanel>
     <dx:ASPxPanel ID="pnlStep" runat="server">
-      <dx:ASPxGridView ID="GrdStep" runat="server" KeyFieldName="STEPID" OnInit="GrdStep_Init" OnDataBinding="GrdStep_DataBinding">
+      <dx:ASPxGridView ID="GrdStep" runat="server" ClientInstanceName="GrdStep" KeyFieldName="STEPID" OnInit="GrdStep_Init" OnDataBinding="GrdStep_DataBinding">
         <Columns>
           <dx:GridViewDataTextColumn FieldName="ORDERNO" Caption="#" />
           <dx:GridViewDataTextColumn FieldName="STEPNAME" Caption="Step" />
@@ -35,12 +57,12 @@
           <dx:GridViewDataTextColumn FieldName="STEPID" Caption="Id" />
         </Columns>
       </dx:ASPxGridView>
-      <dx:ASPxButton ID="cmdUp" runat="server" Text="Up" AutoPostBack="false" />
-      <dx:ASPxButton ID="cmdDown" runat="server" Text="Down" AutoPostBack="false" />
+      <dx:ASPxButton ID="cmdUp" runat="server" Text="Up" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ StepAction('MOVESTEPUP'); }" />
+      <dx:ASPxButton ID="cmdDown" runat="server" Text="Down" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ StepAction('MOVESTEPDOWN'); }" />
       <dx:ASPxButton ID="btnDesigner" runat="server" Text="Designer" AutoPostBack="false" />
-      <dx:ASPxButton ID="btnNewStep" runat="server" Text="New step" AutoPostBack="false" />
-      <dx:ASPxButton ID="btnEditStep" runat="server" Text="Edit step" AutoPostBack="false" />
-      <dx:ASPxButton ID="btnDelStep" runat="server" Text="Delete step" AutoPostBack="false" />
+      <dx:ASPxButton ID="btnNewStep" runat="server" Text="New step" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ OpenStep('N'); }" />
+      <dx:ASPxButton ID="btnEditStep" runat="server" Text="Edit step" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ OpenStep('E'); }" />
+      <dx:ASPxButton ID="btnDelStep" runat="server" Text="Delete step" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ StepAction('DELETESTEP'); }" />
     </dx:ASPxPanel>
     <dx:ASPxCheckBox ID="chkAppendComments" runat="server" Text="Append comments" />
   </ContentTemplate></asp:UpdatePanel>
@@ -65,10 +87,11 @@
   <dx:ASPxComboBox ID="lkpProfile" runat="server" />
   <dx:ASPxLabel ID="ASPxLabel17" runat="server" /> <dx:ASPxLabel ID="ASPxLabel24" runat="server" />
   </ContentTemplate></asp:UpdatePanel>
-  <dx:ASPxButton ID="btnOK" runat="server" Text="Save" AutoPostBack="false" />
-  <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" />
+  <dx:ASPxButton ID="btnOK" runat="server" Text="Save" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ __doPostBack('', 'SAVEWORKFLOW'); }" />
+  <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ CloseWorkflowPage('F'); }" />
   <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl3" runat="server" /></dx:ASPxPopupControl>
-  <dx:ASPxPopupControl ID="WinDocBrowser" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
+  <dx:ASPxPopupControl ID="GeneralWindowNewWorkflow" runat="server" ClientInstanceName="_GeneralWindowNewWorkflow" HeaderText="Step" />
+  <dx:ASPxPopupControl ID="WinDocBrowser" runat="server" ClientInstanceName="_WinDocBrowser"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
 </form>
 </body>
 </html>

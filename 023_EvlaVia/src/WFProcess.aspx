@@ -6,7 +6,17 @@
      takes the transition (commit). --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
-<head runat="server"><title>Workflow step</title><link rel="stylesheet" href="css/site.css" /></head>
+<head runat="server"><title>Workflow step</title><link rel="stylesheet" href="css/site.css" />
+<script type="text/javascript">
+  // OK posts "COMMIT##<transition>##"; the transition is the one the shown chooser holds (list, drop-down or the one check box)
+  function HideProcessWindow() { }
+  function update_cabinet() { document.forms[0].style.display = 'none'; document.body.appendChild(document.createTextNode('The step is done.')); }
+  function SelectedTransition() {
+    if (rdTransition.GetVisible()) return rdTransition.GetValue();
+    if (cmbTransition.GetVisible()) return cmbTransition.GetValue();
+    return chkTransition.GetChecked() ? chkTransition.GetMainElement().title : null;
+  }
+</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
@@ -32,10 +42,10 @@
   <asp:UpdatePanel ID="upNextAction" runat="server" UpdateMode="Conditional"><ContentTemplate>
     <dx:ASPxRoundPanel ID="pnlUserAction" runat="server" HeaderText="Action">
 
-        <dx:ASPxRadioButtonList ID="rdTransition" runat="server" />
-        <dx:ASPxCheckBox ID="chkTransition" runat="server" />
+        <dx:ASPxRadioButtonList ID="rdTransition" runat="server" ClientInstanceName="rdTransition" />
+        <dx:ASPxCheckBox ID="chkTransition" runat="server" ClientInstanceName="chkTransition" />
         <dx:ASPxLabel ID="lblTrans" runat="server" Text="Next step" />
-        <dx:ASPxComboBox ID="cmbTransition" runat="server" />
+        <dx:ASPxComboBox ID="cmbTransition" runat="server" ClientInstanceName="cmbTransition" />
         <dx:ASPxLabel ID="lblparticipant" runat="server" Text="Participants" />
         <asp:UpdatePanel ID="UpdNextParti" runat="server" UpdateMode="Conditional"><ContentTemplate><uc:Attachment ID="NextStepParti" runat="server" /></ContentTemplate></asp:UpdatePanel>
         <dx:ASPxLabel ID="lblCompletesWF" runat="server" />
@@ -55,7 +65,7 @@
   <asp:HiddenField ID="hdnblnFoundPDF" runat="server" />
   <dx:ASPxCheckBox ID="chkTakeOwnership" runat="server" Text="Take ownership" />
   <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" />
-  <dx:ASPxButton ID="btnOk" runat="server" Text="OK" AutoPostBack="false" />
+  <dx:ASPxButton ID="btnOk" runat="server" Text="OK" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ __doPostBack('', 'COMMIT##' + (SelectedTransition() || '') + '##'); }" />
   <dx:ASPxHiddenField ID="hdnWFProcess" runat="server" />
   <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
   <dx:ASPxCallbackPanel ID="cbPnlMenu" runat="server" OnCallback="cbPnlMenu_Callback"><dx:ASPxPopupMenu ID="MnuGrid" runat="server" /></dx:ASPxCallbackPanel>

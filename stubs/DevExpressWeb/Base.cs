@@ -54,7 +54,7 @@ namespace DevExpress.Web
     }
 
     /// <summary>Base of the controls: a client name, client-visible flag, JS properties and client events, written into the page.</summary>
-    public class ASPxWebControl : WebControl
+    public partial class ASPxWebControl : WebControl
     {
         public ASPxWebControl() : base(HtmlTextWriterTag.Div) { }
         public ASPxWebControl(HtmlTextWriterTag tag) : base(tag) { }

@@ -16,5 +16,5 @@
 <asp:HiddenField ID="HdnShowOnlyInitiator" runat="server" />
 <asp:HiddenField ID="HdnShowWFUser" runat="server" />
 <dx:ASPxPopupMenu ID="ContextMenuDocs" runat="server" />
-<dx:ASPxHyperLink ID="lnkAddDoc" runat="server" Text="Add" />
+<dx:ASPxHyperLink ID="lnkAddDoc" runat="server" Text="Add" ClientSideEvents-Click="function(s,e){ if (window.BrowseFor) BrowseFor(s.GetMainElement().id.replace(/_lnkAddDoc$/, '')); }" />
 <dx:ASPxPopupControl ID="WinDocBrowser" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>

@@ -1,0 +1,110 @@
+// Stand-in for DevExpress's client-side API: a small script written once into each page's head that gives every
+// control a client object (under its ClientInstanceName, else its ClientID) with the members the pages' scripts call
+// (GetValue/SetValue, GetText/SetText, GetChecked, SetEnabled, SetVisible, Show/Hide, SetHeaderText, SetContentUrl,
+// PerformCallback ...), joins the control's ClientSideEvents to the browser's events, and raises Init, and, after a
+// callback (a post-back to the control, see Containers.cs), EndCallback / CallbackComplete with its JSProperties.
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using System.Web;
+using System.Web.Script.Serialization;
+using System.Web.UI;
+
+namespace DevExpress.Web
+{
+    public partial class ASPxWebControl
+    {
+        protected override void OnPreRender(EventArgs e) { base.OnPreRender(e); ClientApi.Register(this); }
+    }
+
+    /// <summary>Collects the page's controls at PreRender and writes their client objects and the client library into the head.</summary>
+    public class ClientApi : Control
+    {
+        readonly List<ASPxWebControl> controls = new List<ASPxWebControl>();
+
+        internal static void Register(ASPxWebControl c)
+        {
+            Page page = c.Page;
+            if (page == null) return;
+            var api = page.Items[typeof(ClientApi)] as ClientApi;
+            if (api == null)
+            {
+                if (page.Header == null) return;   // a page without a server-side head gets no client objects
+                api = new ClientApi();
+                page.Items[typeof(ClientApi)] = api;
+                page.Header.Controls.Add(api);
+            }
+            api.controls.Add(c);
+        }
+
+        protected override void Render(HtmlTextWriter writer)
+        {
+            var js = new JavaScriptSerializer();
+            string target = Page.IsPostBack ? Page.Request.Form["__EVENTTARGET"] : null;
+            var list = controls.Select(c => new Dictionary<string, object> {
+                { "id", c.ClientID }, { "uid", c.UniqueID }, { "name", c.ClientInstanceName ?? "" }, { "kind", c.GetType().Name },
+                { "events", c.ClientSideEvents.All.Where(p => !string.IsNullOrEmpty(p.Value)).ToDictionary(p => p.Key, p => p.Value) },
+                { "props", c.JSProperties }, { "ended", target == c.UniqueID } }).ToList();
+            writer.Write("<script type=\"text/javascript\">\n" + Library + "\ndxStandIn.init(" + js.Serialize(list) + ");\n</script>\n");
+        }
+
+        const string Library = @"var dxStandIn = window.dxStandIn || (function () {
+  var dx = { all: [] };
+  function form() { return document.forms[0]; }
+  function field(n) { var f = form(), i = f.elements[n]; if (!i) { i = document.createElement('input'); i.type = 'hidden'; i.name = n; i.id = n; f.appendChild(i); } return i; }
+  dx.post = function (target, arg) { field('__EVENTTARGET').value = target || ''; field('__EVENTARGUMENT').value = arg == null ? '' : arg; form().submit(); };
+  if (typeof window.__doPostBack != 'function') window.__doPostBack = dx.post;
+  function Ctl(c) { this.c = c; this.name = c.name || c.id; for (var k in c.props) this[k] = c.props[k]; }
+  Ctl.prototype = {
+    GetMainElement: function () { return document.getElementById(this.c.id); },
+    input: function () { var e = this.GetMainElement(); if (!e) return null; if (/^(INPUT|SELECT|TEXTAREA)$/.test(e.tagName)) return e; return e.querySelector('input,select,textarea'); },
+    GetValue: function () { var e = this.GetMainElement(); if (e && /CheckBoxList|RadioButtonList/.test(this.c.kind)) { var ch = e.querySelector('input:checked'); return ch ? ch.value : null; } var i = this.input(); if (!i) return null; if (i.type == 'checkbox' || i.type == 'radio') return i.checked; return i.value === '' ? null : i.value; },
+    SetValue: function (v) { var i = this.input(); if (!i) return; if (i.type == 'checkbox' || i.type == 'radio') i.checked = !!v; else i.value = v == null ? '' : v; },
+    GetText: function () { var i = this.input(); if (i && i.tagName == 'SELECT') return i.selectedIndex < 0 ? '' : i.options[i.selectedIndex].text; if (i) return i.value; var e = this.GetMainElement(); return e ? e.textContent : ''; },
+    SetText: function (t) { var i = this.input(); if (i) i.value = t; else { var e = this.GetMainElement(); if (e) e.textContent = t; } },
+    GetChecked: function () { return !!this.GetValue(); }, SetChecked: function (v) { this.SetValue(v); },
+    GetSelectedIndex: function () { var i = this.input(); return i && i.tagName == 'SELECT' ? i.selectedIndex : -1; },
+    SetSelectedIndex: function (n) { var i = this.input(); if (i && i.tagName == 'SELECT') i.selectedIndex = n; },
+    GetEnabled: function () { var i = this.input() || this.GetMainElement(); return !(i && i.disabled); },
+    SetEnabled: function (v) { var e = this.GetMainElement(); if (!e) return; (e.matches('input,select,textarea,button') ? [e] : e.querySelectorAll('input,select,textarea,button')).forEach(function (i) { i.disabled = !v; }); },
+    GetVisible: function () { var e = this.GetMainElement(); return !!e && e.style.display != 'none'; },
+    SetVisible: function (v) { var e = this.GetMainElement(); if (e) e.style.display = v ? '' : 'none'; },
+    SetClientVisible: function (v) { this.SetVisible(v); },
+    IsVisible: function () { return this.GetVisible(); },
+    Show: function () { var e = this.GetMainElement(); if (!e) return; if (/Popup/.test(this.c.kind)) { e.style.cssText += ';position:fixed;left:3%;top:3%;width:94%;height:92%;background:#fff;border:1px solid #888;z-index:1000;overflow:auto'; var f = e.querySelector('iframe'); if (f) f.style.cssText = 'width:100%;height:92%;border:0'; } e.style.display = 'block'; },
+    Hide: function () { var e = this.GetMainElement(); if (e) e.style.display = 'none'; },
+    SetHeaderText: function (t) { var e = this.GetMainElement(); if (!e) return; var h = e.querySelector('.dxHeader'); if (!h) { h = document.createElement('div'); h.className = 'dxHeader'; e.insertBefore(h, e.firstChild); } h.textContent = t; },
+    GetContentIFrame: function () { var e = this.GetMainElement(); if (!e) return null; var f = e.querySelector('iframe'); if (!f) { f = document.createElement('iframe'); f.name = this.name + '_CIF'; f.style.cssText = 'width:100%;height:92%;border:0'; e.appendChild(f); } return f; },
+    GetContentIFrameWindow: function () { var f = this.GetContentIFrame(); return f && f.contentWindow; },
+    SetContentUrl: function (u) { var f = this.GetContentIFrame(); if (f) f.src = u; },
+    RefreshContentUrl: function () { var f = this.GetContentIFrame(); if (f) f.contentWindow.location.reload(); },
+    SetContentHtml: function (h) { var e = this.GetMainElement(); if (e) e.innerHTML = h; },
+    PerformCallback: function (arg) { dx.post(this.c.uid, arg); },
+    SendCallback: function (arg) { dx.post(this.c.uid, arg); },
+    Refresh: function () { dx.post(this.c.uid, ''); },
+    Focus: function () { var i = this.input(); if (i) i.focus(); }, SetFocus: function () { this.Focus(); },
+    InCallback: function () { return false; }, AdjustControl: function () { }, SetWidth: function () { }, SetHeight: function () { }, UpdatePosition: function () { },
+    rows: function () { var e = this.GetMainElement(); return e ? Array.prototype.slice.call(e.querySelectorAll('tr[data-key]')) : []; },
+    GetFocusedRowIndex: function () { var r = this.rows(); for (var i = 0; i < r.length; i++) if (/\bdxFocused\b/.test(r[i].className)) return i; return -1; },
+    SetFocusedRowIndex: function (n) { this.rows().forEach(function (r, i) { r.className = r.className.replace(/\s*dxFocused/g, '') + (i == n ? ' dxFocused' : ''); }); },
+    GetRowKey: function (n) { var r = this.rows()[n]; return r ? r.getAttribute('data-key') : null; },
+    GetVisibleRowsOnPage: function () { return this.rows().length; },
+    raise: function (name, e) { var h = this.c.events[name]; if (!h) return; e = e || {}; (0, eval)('(' + h + ')')(this, e); return e; }
+  };
+  dx.init = function (list) { list.forEach(function (c) { var o = new Ctl(c); dx.all.push(o); if (c.name) window[c.name] = o; else if (!(c.id in window) || window[c.id] instanceof Element) window[c.id] = o; }); };
+  document.addEventListener('DOMContentLoaded', function () {
+    dx.all.forEach(function (o) {
+      var e = o.GetMainElement(); if (!e) return;
+      var ev = o.c.events;
+      if (/Grid/.test(o.c.kind)) e.addEventListener('click', function (x) { var r = x.target.closest('tr[data-key]'); if (!r) return; var i = o.rows().indexOf(r); o.SetFocusedRowIndex(i); o.raise('FocusedRowChanged'); o.raise('RowClick', { visibleIndex: i }); });
+      ['ValueChanged', 'TextChanged', 'CheckedChanged', 'SelectedIndexChanged'].forEach(function (n) { if (ev[n]) e.addEventListener('change', function () { o.raise(n, { processOnServer: false }); }); });
+      if (ev.Click && !/Button/.test(o.c.kind)) e.addEventListener('click', function () { o.raise('Click', { processOnServer: false }); });
+      if (ev.ItemClick) e.addEventListener('click', function (x) { var a = x.target.closest('[data-item-name]'); if (a) { x.preventDefault(); o.raise('ItemClick', { item: { name: a.getAttribute('data-item-name'), GetText: function () { return a.textContent; } }, processOnServer: false }); } });
+    });
+    dx.all.forEach(function (o) { o.raise('Init'); });
+    dx.all.forEach(function (o) { if (o.c.ended) { o.raise('EndCallback'); o.raise('CallbackComplete', { result: window[o.name + '_result'], parameter: '' }); } });
+  });
+  return dx;
+})();";
+    }
+}
