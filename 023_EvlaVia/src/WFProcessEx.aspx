@@ -12,6 +12,7 @@
     location = 'WFProcess.aspx?WFID=' + instanceId + '&TREETAG=' + encodeURIComponent(document.getElementById('hdnTreeFocusedNodeTag').value) + '&TRANSID=' + encodeURIComponent(transId);
     return false;
   }
+  function ShowAllComments() { location = 'WFAllComents.aspx?WFINSID=' + document.getElementById('hdnWFInstanceID').value; }
   function btnDropdownOk_Click(s, e) { var c = document.getElementById('cmbTransition'); if (c && c.value) WFActionClick(c.value, '', document.getElementById('hdnWFInstanceID').value); }
 </script></head>
 <body>
@@ -29,7 +30,7 @@
         <td id="tddoc" runat="server"><asp:UpdatePanel ID="UpdDocs" runat="server" UpdateMode="Conditional"><ContentTemplate><uc:Attachment ID="DocsAttachement" runat="server" /></ContentTemplate></asp:UpdatePanel></td></tr>
     <tr><td><dx:ASPxLabel ID="lblRefDocs" runat="server" Text="Attach documents" /></td>
         <td><asp:UpdatePanel ID="UpdAttachment" runat="server" UpdateMode="Conditional"><ContentTemplate><uc:Attachment ID="AttachDocsAttachement" runat="server" /></ContentTemplate></asp:UpdatePanel></td></tr>
-    <tr><td><dx:ASPxLabel ID="lblComment" runat="server" Text="Comment" /> <dx:ASPxHyperLink ID="lnkComment" runat="server" Text="All comments" /></td>
+    <tr><td><dx:ASPxLabel ID="lblComment" runat="server" Text="Comment" /> <dx:ASPxHyperLink ID="lnkComment" runat="server" Text="All comments" NavigateUrl="javascript:ShowAllComments()" /></td>
         <td><dx:ASPxMemo ID="txtUserComments" runat="server" /></td></tr>
     <tr id="trButtons" runat="server"><td id="tdActions" runat="server" colspan="2"><table><asp:PlaceHolder ID="PlaceHolder1" runat="server" /></table></td></tr>
     <tr id="trDropdown" runat="server"><td><dx:ASPxLabel ID="ASPxLabel1" runat="server" Text="Action" /></td>
