@@ -7,7 +7,7 @@
 <head runat="server"><title>Delegate</title><link rel="stylesheet" href="css/site.css" />
 <script type="text/javascript">
   function btnDelegate_Click(s, e) { __doPostBack('', 'COMMIT'); }
-  function HideProcessWindow() { if (window.parent && window.parent !== window && window.parent.HideProcessWindow) window.parent.HideProcessWindow(); else document.getElementById('lblDone').style.display = 'inline'; }
+  function HideProcessWindow() { if (window.parent && window.parent !== window && window.parent.HideProcessWindow) window.parent.HideProcessWindow(); else window.addEventListener('DOMContentLoaded', function () { document.getElementById('lblDone').style.display = 'inline'; }); }
   function RefreshWFList() { if (window.parent && window.parent !== window && window.parent.RefreshWFList) window.parent.RefreshWFList(); }
   function btnClose_Click(s, e) { if (window.parent && window.parent !== window && window.parent.HideProcessWindow) window.parent.HideProcessWindow(); else window.close(); }
 </script></head>
