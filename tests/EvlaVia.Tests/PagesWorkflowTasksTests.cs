@@ -115,5 +115,16 @@ namespace EvlaVia.Tests
             Assert.Equal("GR0001", Sql("SELECT DELEGATEDTO FROM WFINSTANCEDETAILS WHERE INSTANCEID = " + second).ToString().Trim());
             Assert.Equal("", Sql("SELECT ISNULL(DELEGATEDTO, '') FROM WFINSTANCEDETAILS WHERE INSTANCEID = " + first).ToString());
         }
+
+        [Fact]
+        public void TheExplorerTellsAParticipantOfHisNewStepOnce()
+        {
+            string instance = Start("WF00000916", "ST00000916", "TR00000916");
+            var call = new StringContent("{}", System.Text.Encoding.UTF8, "application/json");
+            string told = http.PostAsync(site.Url + "Main.aspx/GetTaskIndicators", call).Result.Content.ReadAsStringAsync().Result;
+            Assert.Contains(",Check WF00000916,Check it,1,WFTASKS," + instance, told);   // the explorer's indicator (WF_CHECKNEWEVENTS)
+            http.PostAsync(site.Url + "Main.aspx/GetTaskIndicators", new StringContent("{}", System.Text.Encoding.UTF8, "application/json")).Wait();
+            Assert.Equal("1", Sql("SELECT COUNT(*) FROM EVENTNOTIFICATION WHERE USERID = 'UR0001' AND EVENTTYPE = 'WFTASKS' AND REFID = '" + instance + "'").ToString());
+        }
     }
 }
