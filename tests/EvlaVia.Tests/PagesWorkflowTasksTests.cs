@@ -126,5 +126,15 @@ namespace EvlaVia.Tests
             http.PostAsync(site.Url + "Main.aspx/GetTaskIndicators", new StringContent("{}", System.Text.Encoding.UTF8, "application/json")).Wait();
             Assert.Equal("1", Sql("SELECT COUNT(*) FROM EVENTNOTIFICATION WHERE USERID = 'UR0001' AND EVENTTYPE = 'WFTASKS' AND REFID = '" + instance + "'").ToString());
         }
+
+        [Fact]
+        public void TheActionReportCountsTheStepsAUserActedOn()
+        {
+            string instance = Start("WF00000917", "ST00000917", "TR00000917");
+            string process = "WFProcess.aspx?WFID=" + instance + "&TREETAG=WFLOWATM";
+            Post(process, Get(process), new Dictionary<string, string> { { "__EVENTARGUMENT", "COMMIT##TR00000917##" }, { "txtComment", "Done" } });
+            string report = WebUtility.HtmlDecode(Get("ShowReport.aspx?reportName=AReport1"));   // the user's actions by workflow and step (WF_REPORTS 1)
+            Assert.Matches("data-field=\"WFNAME\">Check WF00000917</td><td data-field=\"STEPNAME\">Check it</td><td data-field=\"PROCESSCOUNT\">1<", report);
+        }
     }
 }
