@@ -1709,3 +1709,24 @@ ALTER TABLE WFINSTANCEMASTER ADD INSTANCELOCKBY NVARCHAR(MAX) NULL
 GO
 ALTER TABLE WFINSTANCEMASTER ADD INSTANCEVIEWBY NVARCHAR(MAX) NULL
 GO
+-- ==== 023 EvlaVia: the recycle bin (who deleted a file or folder and when: DELETEFILEFOLDER, DELETESINGLEFILE) ====
+ALTER TABLE CONTAINER ADD DELETEDDATE DATETIME NULL
+GO
+ALTER TABLE CONTAINER ADD DELETEBY CHAR(6) NULL
+GO
+ALTER TABLE FOLDERSTRUCTURE ADD DELETEDDATE DATETIME NULL
+GO
+ALTER TABLE FOLDERSTRUCTURE ADD DELETEBY CHAR(6) NULL
+GO
+-- The icon of a cabinet made from a restricting folder template (NewCabinet, Main's new cabinet menu).
+ALTER TABLE CABINETRESTRICTION ADD ICONID INT NULL
+GO
+-- A folder's ownership setting (the web client's Ownership form, read by its property form): the owner it names.
+CREATE TABLE FILEFOLDEROWNER (
+    FOLDERID VARCHAR(10) NOT NULL,
+    OWNERID CHAR(6) NOT NULL
+)
+GO
+-- A saved search's index condition's number (the web client's search pages read it back with the conditions).
+ALTER TABLE SAVESEARCHPROFILE ADD SSPROFID INT NULL
+GO
