@@ -1721,12 +1721,6 @@ GO
 -- The icon of a cabinet made from a restricting folder template (NewCabinet, Main's new cabinet menu).
 ALTER TABLE CABINETRESTRICTION ADD ICONID INT NULL
 GO
--- A folder's ownership setting (the web client's Ownership form, read by its property form): the owner it names.
-CREATE TABLE FILEFOLDEROWNER (
-    FOLDERID VARCHAR(10) NOT NULL,
-    OWNERID CHAR(6) NOT NULL
-)
-GO
 -- A saved search's index condition's number (the web client's search pages read it back with the conditions).
 ALTER TABLE SAVESEARCHPROFILE ADD SSPROFID INT NULL
 GO
