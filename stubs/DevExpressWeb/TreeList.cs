@@ -230,5 +230,32 @@ namespace DevExpress.Web.ASPxTreeList
             }
             w.RenderEndTag();
         }
+
+        /// <summary>Bound mode (Main's folder-search and saved-search trees): the DataSource table's rows as expanded
+        /// nodes keyed by KeyFieldName (the first column where the table has none), each under the node its
+        /// ParentFieldName value names, else a root.</summary>
+        public override void DataBind()
+        {
+            base.DataBind();
+            var table = DataSource as System.Data.DataTable ?? (DataSource as System.Data.DataView)?.Table;
+            if (table == null || table.Columns.Count == 0 || VirtualModeCreateChildren != null) return;
+            roots.Clear(); all.Clear(); built = true; focused = null;
+            string key = table.Columns.Contains(KeyFieldName ?? "") ? KeyFieldName : table.Columns[0].ColumnName;
+            bool parents = table.Columns.Contains(ParentFieldName ?? "");
+            var nodes = new List<TreeListNode>();
+            foreach (System.Data.DataRow r in table.Rows)
+            {
+                var n = new TreeListNode(Convert.ToString(r[key])) { DataItem = r, Owner = this, Expanded = true };
+                foreach (System.Data.DataColumn c in table.Columns) n[c.ColumnName] = r[c] is DBNull ? null : r[c];
+                all[n.Key] = n;
+                nodes.Add(n);
+            }
+            foreach (var n in nodes)
+            {
+                TreeListNode p;
+                if (parents && all.TryGetValue(Convert.ToString(n[ParentFieldName]), out p) && p != n) { n.ParentNode = p; p.ChildNodes.Add(n); p.HasChildren = true; }
+                else roots.Add(n);
+            }
+        }
     }
 }
