@@ -1,0 +1,123 @@
+using System.Collections.Generic;
+using System.Data.SqlClient;
+using System.Net;
+using System.Net.Http;
+using System.Text;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>The explorer's jobs on documents and folders over HTTP (issue 23): delete to the recycle bin, copy, cut
+    /// and paste (Main's post-backs as its script sends them) and a document's new owner (ChangeOwner.aspx).</summary>
+    [Collection("site")]
+    public class PagesFoldersDocumentsTests
+    {
+        readonly SiteFixture site;
+        readonly HttpClient http;
+        public PagesFoldersDocumentsTests(SiteFixture site)
+        {
+            this.site = site;
+            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer() }) { Timeout = System.TimeSpan.FromMinutes(5) };
+            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
+            string page = http.GetStringAsync(site.Url + "Default.aspx").Result;
+            Post("Default.aspx", page, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
+        }
+
+        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
+
+        string Post(string page, string html, Dictionary<string, string> values)
+        {
+            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
+            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
+            return http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result;
+        }
+
+        /// <summary>Main's post-back to TARGET ('' for the page) with ARGUMENT, as its script sends it.</summary>
+        string Main(string target, string argument)
+        {
+            string main = http.GetStringAsync(site.Url + "Main.aspx").Result;
+            return Post("Main.aspx", main, new Dictionary<string, string> { { "__EVENTTARGET", target }, { "__EVENTARGUMENT", argument } });
+        }
+
+        string Upload(string folder, string name, string text)
+        {
+            var form = new MultipartFormDataContent();
+            form.Add(new ByteArrayContent(Encoding.UTF8.GetBytes(text)), "file", name);
+            return http.PostAsync(site.Url + "UploadFile.aspx?FolderID=" + folder, form).Result.Content.ReadAsStringAsync().Result.Trim();
+        }
+
+        object Scalar(string sql)
+        {
+            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
+            using (var c = new SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
+            {
+                c.Open();
+                return new SqlCommand(sql, c).ExecuteScalar();
+            }
+        }
+
+        /// <summary>A cabinet NAME (id FD0000070N) holding the folder "Inner" (FD0000070N+1).</summary>
+        void Cabinet(int n, string name)
+        {
+            string id = "FD" + n.ToString("00000000"), inner = "FD" + (n + 1).ToString("00000000");
+            Scalar("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('" + id + "', '" + name + "', '0', GETDATE(), GETDATE(), 'UR0001', 1, 1, 'N')");
+            Scalar("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('" + inner + "', 'Inner', '" + id + "', GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N')");
+        }
+
+        [Fact]
+        public void ADeletedDocumentAndADeletedFolderGoToTheRecycleBin()
+        {
+            Cabinet(701, "Drafts");
+            string doc = Upload("FD00000702", "draft.txt", "draft");
+            string kept = Upload("FD00000702", "kept.txt", "kept");
+            Assert.Matches("^FL\\d{8}$", doc);
+
+            Main("", "DeleteFileFolderList##" + doc + "##true");
+            Assert.Equal("Y|Y|UR0001", Scalar("SELECT FILEDELETEFLAG + '|' + SELFDELETEFLAG + '|' + DELETEBY FROM CONTAINER WHERE FILEID = '" + doc + "'"));
+            Assert.Equal("N", Scalar("SELECT FILEDELETEFLAG FROM CONTAINER WHERE FILEID = '" + kept + "'"));
+
+            // the cabinet: itself listed in the bin, what it holds deleted with it
+            Main("", "DeleteFileFolderList##FD00000701##false");
+            Assert.Equal("Y|Y", Scalar("SELECT FOLDERDELETEFLAG + '|' + SELFDELETEFLAG FROM FOLDERSTRUCTURE WHERE FOLDERID = 'FD00000701'"));
+            Assert.Equal("Y|N", Scalar("SELECT FOLDERDELETEFLAG + '|' + SELFDELETEFLAG FROM FOLDERSTRUCTURE WHERE FOLDERID = 'FD00000702'"));
+            Assert.Equal("Y|N", Scalar("SELECT FILEDELETEFLAG + '|' + SELFDELETEFLAG FROM CONTAINER WHERE FILEID = '" + kept + "'"));
+            string main = http.GetStringAsync(site.Url + "Main.aspx").Result;
+            string root = Post("Main.aspx", main, new Dictionary<string, string> { { "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##" }, { "TreeMain", "0" } });
+            Assert.DoesNotMatch(">Drafts</a>", root);
+        }
+
+        [Fact]
+        public void ADocumentCopiedIntoItsOwnFolderIsKeptUnderAFreeNameAndOneCutMovesUnlessTheNameIsTaken()
+        {
+            Cabinet(711, "Letters");
+            string doc = Upload("FD00000711", "letter.txt", "dear");
+            // copy into its own folder: both kept, the copy under the next free name, its content the same
+            Main("TreeMain", "CutCopyFileFolderList##COPY##" + doc + "##FD00000711##x##FD00000711");
+            Assert.Equal("dear", Encoding.UTF8.GetString((byte[])Scalar("SELECT DOCUMENT FROM CONTAINER WHERE FOLDERID = 'FD00000711' AND FILENAME = 'letter (1).txt'")));
+            // copy into another folder: the same name there
+            Main("TreeMain", "CutCopyFileFolderList##COPY##" + doc + "##FD00000712##x##FD00000711");
+            Assert.Equal(1, (int)Scalar("SELECT COUNT(*) FROM CONTAINER WHERE FOLDERID = 'FD00000712' AND FILENAME = 'letter.txt' AND FILEDELETEFLAG = 'N'"));
+            // cut into a folder holding the name: it stays where it is (the page asks what to do)
+            Main("TreeMain", "CutCopyFileFolderList##CUT##" + doc + "##FD00000712##x##FD00000711");
+            Assert.Equal("FD00000711", Scalar("SELECT FOLDERID FROM CONTAINER WHERE FILEID = '" + doc + "'"));
+            // the copy cut into the inner folder moves there
+            string copy = (string)Scalar("SELECT FILEID FROM CONTAINER WHERE FOLDERID = 'FD00000711' AND FILENAME = 'letter (1).txt'");
+            Main("TreeMain", "CutCopyFileFolderList##CUT##" + copy + "##FD00000712##x##FD00000711");
+            Assert.Equal("FD00000712", Scalar("SELECT FOLDERID FROM CONTAINER WHERE FILEID = '" + copy + "'"));
+        }
+
+        [Fact]
+        public void ADocumentGetsTheOwnerPickedInChangeOwner()
+        {
+            Cabinet(721, "Owned");
+            string doc = Upload("FD00000721", "owned.txt", "mine");
+            string url = "ChangeOwner.aspx?FFID=" + doc + "&OWNERID=UR0001";
+            string form = http.GetStringAsync(site.Url + url).Result;
+            Assert.Contains("CLERK", form);
+            string saved = Post(url, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SaveData##CLERK##UR0002" } });
+            Assert.Contains("closeChangeOwner('','CLERK','UR0002')", saved);
+            Assert.Equal("UR0002", Scalar("SELECT OWNERID FROM CONTAINER WHERE FILEID = '" + doc + "'"));
+        }
+    }
+}
