@@ -7,6 +7,8 @@ Partial Public NotInheritable Class SqlServerFixture
     Private Sub Seed(ByVal c As SqlConnection)
         Exec(c, "INSERT INTO SETTING (SR_NO,OCRENABLE) VALUES (1,0)")
         Exec(c, "INSERT INTO CONTAINER (FILEID,FILENAME,FOLDERID,OCR_FLAG,FILEDELETEFLAG,DOCUMENT) VALUES ('FL00000001','scan.pdf','FD00000001',1,'N',@p0)", Text.Encoding.ASCII.GetBytes("%PDF-1.4"))
+        ' a document the pass is working on (OCR_FLAG 10), whose stored content the version test keeps
+        Exec(c, "INSERT INTO CONTAINER (FILEID,FILENAME,FOLDERID,OCR_FLAG,FILEDELETEFLAG,VERSIONS,DOCUMENT) VALUES ('FL00000002','letter.pdf','FD00000001',10,'N',1,@p0)", Text.Encoding.ASCII.GetBytes("%PDF-1.4 letter"))
     End Sub
 
     Private Sub Started()
@@ -36,5 +38,18 @@ Public Class OCRServiceTests
         GetType(MelranexOCR).GetMethod("StartInexing", f).Invoke(s, Nothing)
         Assert.Equal(1, CInt(SqlServerFixture.Scalar("SELECT OCR_FLAG FROM CONTAINER WHERE FILEID='FL00000001'")))
         Assert.Equal("%PDF-1.4", Text.Encoding.ASCII.GetString(CType(SqlServerFixture.Scalar("SELECT DOCUMENT FROM CONTAINER WHERE FILEID='FL00000001'"), Byte())))
+    End Sub
+
+    ' Before it writes an OCRed document over the stored one (OCRVerNot not set, import or re-OCR), the pass keeps the
+    ' stored content as a version of the document, owned by the service's user.
+    <Fact>
+    Public Sub TheOCRPassKeepsTheStoredDocumentAsAVersion()
+        Dim s As New MelranexOCR()
+        s.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
+        s.objDB.OpenConnection()
+        s.Addversion4("FL00000002")
+        Assert.Equal("%PDF-1.4 letter", Text.Encoding.ASCII.GetString(CType(SqlServerFixture.Scalar("SELECT DOCUMENT FROM FILEVERSION WHERE FILEID='FL0000000200001'"), Byte())))
+        Assert.Equal("letter.pdf", SqlServerFixture.Scalar("SELECT SAVEASEXTNAME FROM FILEVERSION WHERE FILEID='FL0000000200001'"))
+        Assert.Equal("2|UR0000", SqlServerFixture.Scalar("SELECT CONVERT(VARCHAR(5), VERSIONS) + '|' + VERSIONOWNER FROM CONTAINER WHERE FILEID='FL00000002'"))
     End Sub
 End Class
