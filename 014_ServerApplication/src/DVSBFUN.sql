@@ -625,3 +625,21 @@ BEGIN
     RETURN ISNULL(@DUP, '-1')
 END
 GO
+-- "IDPATH>NAMEPATH" of a file or folder whether deleted or not (the recycle bin's location column).
+CREATE FUNCTION DBO.GETACTUALPATH (@ID VARCHAR(10))
+RETURNS NVARCHAR(MAX)
+AS
+BEGIN
+    RETURN DBO.ABSOLUTENAMEPATH(@ID, 'Y')
+END
+GO
+-- A size in bytes as the recycle bin shows it: UNIT 'KB' gives whole kilobytes, rounded up ('3 KB'), else bytes.
+CREATE FUNCTION DBO.CONVERTFILESIZE (@SIZE BIGINT, @UNIT VARCHAR(5))
+RETURNS NVARCHAR(50)
+AS
+BEGIN
+    IF @SIZE IS NULL RETURN NULL
+    IF @UNIT = 'KB' RETURN CONVERT(NVARCHAR(40), (@SIZE + 1023) / 1024) + ' KB'
+    RETURN CONVERT(NVARCHAR(40), @SIZE) + ' bytes'
+END
+GO

@@ -1,0 +1,31 @@
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="EvlaVia.RecycleBin" EnableEventValidation="false" %>
+<%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
+<%-- RecycleBin (Main's "Recycle bin"): the controls its code-behind declares, in their plainest working markup. Delete,
+     restore and empty are the callback panel's parameters Delete, Restore and EmptyBin. --%>
+<!DOCTYPE html>
+<html xmlns="http://www.w3.org/1999/xhtml">
+<head runat="server"><title>Recycle bin</title><link rel="stylesheet" href="css/site.css" /></head>
+<body>
+<form id="form1" runat="server">
+  <asp:ScriptManager ID="ScriptManager1" runat="server" />
+  <dx:ASPxCallbackPanel ID="callbackProfile" runat="server" OnCallback="callbackProfile_Callback">
+    <asp:UpdatePanel ID="UPRecycleBin" runat="server" UpdateMode="Conditional"><ContentTemplate>
+      <dx:ASPxMenu ID="ToolBarRecycleBin" runat="server"><Items>
+        <dx:MenuItem Name="Delete" Text="Delete" /><dx:MenuItem Name="Restore" Text="Restore" /><dx:MenuItem Name="EmptyBin" Text="Empty recycle bin" />
+      </Items></dx:ASPxMenu>
+      <dx:ASPxGridView ID="GrdMain" runat="server" KeyFieldName="FILE_FOLDERID" OnDataBinding="GrdMain_DataBinding" OnHtmlDataCellPrepared="GrdMain_HtmlDataCellPrepared">
+        <Columns>
+          <dx:GridViewDataTextColumn FieldName="ICON" Caption=" " />
+          <dx:GridViewDataTextColumn FieldName="FILEFOLDERNAME" Caption="Name" />
+          <dx:GridViewDataTextColumn FieldName="FILEFOLDERPATH" Caption="Location" />
+          <dx:GridViewDataTextColumn FieldName="FDESC" Caption="Description" />
+          <dx:GridViewDataTextColumn FieldName="DELETEDDATE" Caption="Deleted on" />
+          <dx:GridViewDataTextColumn FieldName="FILESIZE" Caption="Size" />
+          <dx:GridViewDataTextColumn FieldName="USERNAME" Caption="Deleted by" />
+        </Columns>
+      </dx:ASPxGridView>
+    </ContentTemplate></asp:UpdatePanel>
+  </dx:ASPxCallbackPanel>
+</form>
+</body>
+</html>
