@@ -76,6 +76,8 @@ namespace EvlaVia.Tests
             Main("", "DeleteFileFolderList##" + doc + "##true");
             Assert.Equal("Y|Y|UR0001", Scalar("SELECT FILEDELETEFLAG + '|' + SELFDELETEFLAG + '|' + DELETEBY FROM CONTAINER WHERE FILEID = '" + doc + "'"));
             Assert.Equal("N", Scalar("SELECT FILEDELETEFLAG FROM CONTAINER WHERE FILEID = '" + kept + "'"));
+            // once in the bin it is gone from the folder: deleting it again is refused with the page's message
+            Assert.Contains("The file or folder no longer exists.", Main("", "DeleteFileFolderList##" + doc + "##true"));
 
             // the cabinet: itself listed in the bin, what it holds deleted with it
             Main("", "DeleteFileFolderList##FD00000701##false");
