@@ -9,7 +9,7 @@ using Xunit;
 namespace EvlaVia.Tests
 {
     /// <summary>The explorer's jobs on documents and folders over HTTP (issue 23): delete to the recycle bin, copy, cut
-    /// and paste (Main's post-backs as its script sends them) and a document's new owner (ChangeOwner.aspx).</summary>
+    /// and paste (Main's post-backs as its script sends them) a document's new owner (ChangeOwner.aspx) and a search saved (SaveSearch.aspx) into Main's saved-search tree.</summary>
     [Collection("site")]
     public class PagesFoldersDocumentsTests
     {
@@ -120,6 +120,19 @@ namespace EvlaVia.Tests
             string saved = Post(url, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SaveData##CLERK##UR0002" } });
             Assert.Contains("closeChangeOwner('','CLERK','UR0002')", saved);
             Assert.Equal("UR0002", Scalar("SELECT OWNERID FROM CONTAINER WHERE FILEID = '" + doc + "'"));
+        }
+
+        [Fact]
+        public void ASearchSavedUnderANameIsListedInMainsSavedSearches()
+        {
+            string search = http.GetStringAsync(site.Url + "Search.aspx").Result;
+            Post("Search.aspx", search, new Dictionary<string, string> { { "txtFreeSearch", "offer" }, { "chkNameDesc", "chkNameDesc" }, { "btnFreeSearch", "Search" } });
+            string form = http.GetStringAsync(site.Url + "SaveSearch.aspx").Result;
+            Assert.Contains("UpdatemainSearch('SearchTreeSS')", Post("SaveSearch.aspx", form, new Dictionary<string, string> { { "txtSSName", "Offers" }, { "rdgSavesearch", "0" }, { "btnOk", "OK" } }));
+            string ssno = (string)Scalar("SELECT SSNO FROM SAVESEARCH WHERE SSNAME = 'Offers' AND SOWNER = 'UR0001'");
+            Assert.Matches("^SS\\d{4}$", ssno);
+            Assert.Equal("offer", Scalar("SELECT SEARCHTEXT FROM SAVESEARCH WHERE SSNO = '" + ssno + "'"));
+            Assert.Contains("data-key=\"" + ssno + "#", Main("", "SearchTreeSS"));
         }
     }
 }
