@@ -9,7 +9,8 @@ using Xunit;
 namespace EvlaVia.Tests
 {
     /// <summary>The explorer's jobs on documents and folders over HTTP (issue 23): delete to the recycle bin, copy, cut
-    /// and paste (Main's post-backs as its script sends them) a document's new owner (ChangeOwner.aspx) and a search saved (SaveSearch.aspx) into Main's saved-search tree.</summary>
+    /// and paste (Main's post-backs as its script sends them), a document's new owner (ChangeOwner.aspx) and a search
+    /// saved (SaveSearch.aspx) into Main's saved-search tree.</summary>
     [Collection("site")]
     public class PagesFoldersDocumentsTests
     {
