@@ -98,7 +98,9 @@ namespace DevExpress.Web
       var ev = o.c.events;
       if (/Grid/.test(o.c.kind)) e.addEventListener('click', function (x) { var r = x.target.closest('tr[data-key]'); if (!r) return; var i = o.rows().indexOf(r); o.SetFocusedRowIndex(i); o.raise('FocusedRowChanged'); o.raise('RowClick', { visibleIndex: i }); });
       ['ValueChanged', 'TextChanged', 'CheckedChanged', 'SelectedIndexChanged'].forEach(function (n) { if (ev[n]) e.addEventListener('change', function () { o.raise(n, { processOnServer: false }); }); });
-      if (ev.Click && !/Button/.test(o.c.kind)) e.addEventListener('click', function () { o.raise('Click', { processOnServer: false }); });
+      // a button's Click runs in the page's global scope (its inline onclick would see the form's fields under the controls' names)
+      if (ev.Click && /Button/.test(o.c.kind)) e.onclick = function (x) { var a = o.raise('Click', { processOnServer: e.type == 'submit' }); if (!a.processOnServer) x.preventDefault(); };
+      else if (ev.Click) e.addEventListener('click', function () { o.raise('Click', { processOnServer: false }); });
       if (ev.ItemClick) e.addEventListener('click', function (x) { var a = x.target.closest('[data-item-name]'); if (a) { x.preventDefault(); o.raise('ItemClick', { item: { name: a.getAttribute('data-item-name'), GetText: function () { return a.textContent; } }, processOnServer: false }); } });
     });
     dx.all.forEach(function (o) { o.raise('Init'); });
