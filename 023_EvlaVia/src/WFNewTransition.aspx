@@ -30,7 +30,7 @@
     <dx:ASPxCheckBox ID="chkSelectIndex" runat="server" Text="Mandatory indexes" /> <dx:ASPxButton ID="btnSetIndex" runat="server" Text="..." AutoPostBack="false" />
     <dx:ASPxCheckBox ID="chkReqComments" runat="server" Text="Comments required" />
     <dx:ASPxCheckBox ID="chkReqPwd" runat="server" Text="Password required" />
-    <dx:ASPxCheckBox ID="chkDigitallySign" runat="server" Text="Digitally sign" /> <dx:ASPxButton ID="btnConfigure" runat="server" Text="Configure" AutoPostBack="false" />
+    <dx:ASPxCheckBox ID="chkDigitallySign" runat="server" Text="Digitally sign" ClientSideEvents-CheckedChanged="function(s,e){ btnConfigure.SetEnabled(s.GetChecked()); }" /> <dx:ASPxButton ID="btnConfigure" runat="server" ClientInstanceName="btnConfigure" Text="Configure" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ _GeneralWindowNoRefresh.SetContentUrl('WFDigitalSignSetup.aspx'); _GeneralWindowNoRefresh.Show(); }" />
     <dx:ASPxCheckBox ID="chkPreventAttachment" runat="server" Text="No attachments" />
   </ContentTemplate></asp:UpdatePanel>
   <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional" OnUnload="UP_Unload"><ContentTemplate>
@@ -54,7 +54,7 @@
     <dx:ASPxButton ID="btnSave" runat="server" Text="Save" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ __doPostBack('', 'SAVETRANS'); }" />
     <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ CloseTransPage('F'); }" />
   </ContentTemplate></asp:UpdatePanel>
-  <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl3" runat="server" /></dx:ASPxPopupControl>
+  <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server" ClientInstanceName="_GeneralWindowNoRefresh" HeaderText="Digital signature"><dx:PopupControlContentControl ID="PopupControlContentControl3" runat="server" /></dx:ASPxPopupControl>
   <dx:ASPxPopupControl ID="WinDocBrowser" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
 </form>
 </body>

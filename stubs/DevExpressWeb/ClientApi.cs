@@ -44,7 +44,7 @@ namespace DevExpress.Web
             var list = controls.Select(c => new Dictionary<string, object> {
                 { "id", c.ClientID }, { "uid", c.UniqueID }, { "name", c.ClientInstanceName ?? "" }, { "kind", c.GetType().Name },
                 { "events", c.ClientSideEvents.All.Where(p => !string.IsNullOrEmpty(p.Value)).ToDictionary(p => p.Key, p => p.Value) },
-                { "props", c.JSProperties }, { "ended", target == c.UniqueID } }).ToList();
+                { "props", c.JSProperties }, { "ended", target == c.UniqueID }, { "enabled", c.ClientEnabled } }).ToList();
             writer.Write("<script type=\"text/javascript\">\n" + Library + "\ndxStandIn.init(" + js.Serialize(list) + ");\n</script>\n");
         }
 
@@ -52,7 +52,9 @@ namespace DevExpress.Web
   var dx = { all: [] };
   function form() { return document.forms[0]; }
   function field(n) { var f = form(), i = f.elements[n]; if (!i) { i = document.createElement('input'); i.type = 'hidden'; i.name = n; i.id = n; f.appendChild(i); } return i; }
-  dx.post = function (target, arg) { field('__EVENTTARGET').value = target || ''; field('__EVENTARGUMENT').value = arg == null ? '' : arg; form().submit(); };
+  // a client-disabled editor still posts its value, as its server side expects
+  function enableAll() { form().querySelectorAll('[disabled]').forEach(function (i) { i.disabled = false; }); }
+  dx.post = function (target, arg) { field('__EVENTTARGET').value = target || ''; field('__EVENTARGUMENT').value = arg == null ? '' : arg; enableAll(); form().submit(); };
   if (typeof window.__doPostBack != 'function') window.__doPostBack = dx.post;
   function Ctl(c) { this.c = c; this.name = c.name || c.id; for (var k in c.props) this[k] = c.props[k]; }
   Ctl.prototype = {
@@ -93,9 +95,11 @@ namespace DevExpress.Web
   };
   dx.init = function (list) { list.forEach(function (c) { var o = new Ctl(c); dx.all.push(o); if (c.name) window[c.name] = o; else if (!(c.id in window) || window[c.id] instanceof Element) window[c.id] = o; }); };
   document.addEventListener('DOMContentLoaded', function () {
+    if (form()) form().addEventListener('submit', enableAll);
     dx.all.forEach(function (o) {
       var e = o.GetMainElement(); if (!e) return;
       var ev = o.c.events;
+      if (!o.c.enabled) o.SetEnabled(false);   // ClientEnabled = false
       if (/Grid/.test(o.c.kind)) e.addEventListener('click', function (x) { var r = x.target.closest('tr[data-key]'); if (!r) return; var i = o.rows().indexOf(r); o.SetFocusedRowIndex(i); o.raise('FocusedRowChanged'); o.raise('RowClick', { visibleIndex: i }); });
       ['ValueChanged', 'TextChanged', 'CheckedChanged', 'SelectedIndexChanged'].forEach(function (n) { if (ev[n]) e.addEventListener('change', function () { o.raise(n, { processOnServer: false }); }); });
       // a button's Click runs in the page's global scope (its inline onclick would see the form's fields under the controls' names)

@@ -528,7 +528,7 @@ namespace DevExpress.Web
             UploadedFiles.Clear();
             var files = HttpContext.Current.Request.Files;
             for (int i = 0; i < files.Count; i++)
-                if (files.AllKeys[i] == UniqueID) UploadedFiles.Add(new UploadedFile(files[i]));
+                if (files.AllKeys[i] == UniqueID && !string.IsNullOrEmpty(files[i].FileName)) UploadedFiles.Add(new UploadedFile(files[i]));   // a browser posts an empty part for a file input left empty
             return UploadedFiles.Count > 0;
         }
         public void RaisePostDataChangedEvent()
