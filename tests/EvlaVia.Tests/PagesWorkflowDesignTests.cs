@@ -64,13 +64,20 @@ namespace EvlaVia.Tests
             // the step: its participant and a transition that completes the workflow
             string stepPage = "WFNewStep.aspx?MODE=E&STEPID=" + stepId;
             string step = Get(stepPage);
-            step = Post(stepPage, step, new Dictionary<string, string> { { "__EVENTARGUMENT", "AddUser::UR0001::Site Administrator::admin@example.com::STEPPARTICIPANTS" }, { "txtStepName", "Review" } });
+            // without a participant the step's check refuses it: its answer reaches the page's client script (cp_ALERT)
+            string refusedStep = Post(stepPage, step, new Dictionary<string, string> { { "__EVENTTARGET", "ASPxCallbackPanel1" }, { "__EVENTARGUMENT", "" }, { "txtStepName", "Review" } });
+            Assert.Contains("\"cp_ALERT\":\"Choose the participants of the step.\"", refusedStep);
+            // the participant, picked in the user picker as the page opens it
+            string picker = Get("AddWFUser.aspx?OPENFOR=STEPPARTICIPANTS&SHOWUSER=true&ONLYUSERS=true&ITEMLIST=");
+            Assert.Contains("data-key=\"UR0001\"", picker);
+            step = Post(stepPage, step, new Dictionary<string, string> { { "__EVENTARGUMENT", "AddUser::UR0001::Site Administrator::Site Administrator::STEPPARTICIPANTS" }, { "txtStepName", "Review" } });
             string trans = Get("WFNewTransition.aspx?MODE=N");
             string saved = Post("WFNewTransition.aspx?MODE=N", trans, new Dictionary<string, string> { { "__EVENTARGUMENT", "SAVETRANS" }, { "txtActionName", "Approve" }, { "chkCompletesWF", "chkCompletesWF" }, { "__Page$When", "rdTransOccursWhen1" } });
             Assert.Contains("CloseTransPage('T')", saved);
             step = Post(stepPage, step, new Dictionary<string, string> { { "__EVENTARGUMENT", "SAVETRANS" }, { "txtStepName", "Review" } });
             Assert.Contains(">Approve<", step);
-            Post(stepPage, step, new Dictionary<string, string> { { "__EVENTTARGET", "ASPxCallbackPanel1" }, { "__EVENTARGUMENT", "" }, { "txtStepName", "Review" }, { "txtInstructions", "Read the contract" } });
+            string kept = Post(stepPage, step, new Dictionary<string, string> { { "__EVENTTARGET", "ASPxCallbackPanel1" }, { "__EVENTARGUMENT", "" }, { "txtStepName", "Review" }, { "txtInstructions", "Read the contract" } });
+            Assert.Contains("\"cp_ALERT\":\"SUCCESS\"", kept);
             form = Post(wf, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SAVESTEP" }, { "txtWFName", "Contract review" } });
             Assert.Contains(">Site Administrator<", form);   // the step's participant
             string done = Post(wf, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SAVEWORKFLOW" }, { "txtWFName", "Contract review" }, { "txtWFDesc1", "Review of a contract" } });
