@@ -741,6 +741,7 @@ BEGIN
     END
     RETURN
 END
+GO
 -- 023 EvlaVia (WFDocsList): S, the reference documents (comma-separated file ids) of each step an instance reached.
 CREATE FUNCTION DBO.WF_GETREFDOCSLIST (@INSTANCEID INT)
 RETURNS TABLE

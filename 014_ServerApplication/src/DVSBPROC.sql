@@ -4166,6 +4166,8 @@ BEGIN
         UPDATE FOLDERSTRUCTURE SET FOLDERDELETEFLAG = 'N', SELFDELETEFLAG = NULL, DELETEDDATE = NULL, DELETEBY = NULL WHERE FOLDERID = @CUR
         SELECT @CUR = FOLDERHEADER FROM FOLDERSTRUCTURE WHERE FOLDERID = @CUR
     END
+END
+GO
 -- 023 EvlaVia (WF_WorkFlowHistory): an instance's history in three tables: the instance (names for its managers and
 -- watchers), its steps (one row a process: REFDOCSNAME the ♠-separated names, REFDOCSNAME_SEP comma-separated,
 -- DELEGATEDTO and PARTICIPANTLIST as names), and the actions taken in them (ATTACHDOCSID NULL when none).
