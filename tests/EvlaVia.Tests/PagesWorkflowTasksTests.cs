@@ -91,6 +91,8 @@ namespace EvlaVia.Tests
             Assert.Contains(">Please check WF00000912<", comments);   // the comment it was started with
             Assert.Contains(">Checked twice<", comments);             // the comment of the step's action
             Assert.True(comments.IndexOf("Please check WF00000912") < comments.IndexOf("Checked twice"));
+            // the history log the desktop's workflow history (032) and the action report read
+            Assert.Equal("Checked", Sql("SELECT A.TRANSITIONNAME FROM WFUSERACTIONS_LOG A INNER JOIN WFINSTANCEDDETAILS_LOG D ON D.PROCESSID = A.PROCESSID WHERE D.INSTANCEID = " + instance + " AND A.ACTIONBY = 'ADMIN'"));
         }
 
         [Fact]

@@ -497,13 +497,14 @@ Namespace MelranexWorkflow
                 InitiatedBy_Log = TriggeredBy
                 SaveObject("WFINSTANCEMASTER", "InstanceID", Me, GetType(IWFinstanceMaster), SaveMode.Insert)
                 ' the log the history pages and reports read (WFINSTANCEMASTER_LOG)
-                Execute("INSERT INTO WFINSTANCEMASTER_LOG (INSTANCEID,WFID,WFNAME,DOCIDS,DOCNAMES,MANAGERS,WATCHERS,TRIGGERTYPE,TRIGGEREDBY,INITIATEDATE,COMMENTS) VALUES (@I,@W,@N,@D,@DN,@M,@WA,@T,@B,@DT,@C)",
+                Execute("INSERT INTO WFINSTANCEMASTER_LOG (INSTANCEID,WFID,WFNAME,DOCIDS,DOCNAMES,MANAGERS,WATCHERS,TRIGGERTYPE,TRIGGEREDBY,INITIATEDATE,COMMENTS) SELECT @I,@W,@N,@D,@DN,DBO.GETNAMELIST(@M),DBO.GETNAMELIST(@WA),@T,ISNULL((SELECT USERNAME FROM USERMASTER WHERE USERID=@B),@B),@DT,@C",
                         "I", InstanceID, "W", WFID, "N", WFname_Log, "D", DocIDs, "DN", DocNames_Log, "M", Managers, "WA", Watchers, "T", TriggerType, "B", TriggeredBy, "DT", InitiateDate, "C", Comments)
                 Dim objDetails As New WFinstanceDetails With {
                     .ProcessID = ProcessID, .InstanceID = InstanceID, .StepID = CurrentStep, .StepName_Log = objStep.STEPNAME,
                     .StepInstructions_Log = objStep.STEPINSTRUCTIONS, .AssignedDate = Now, .DueDate = Now.AddDays(objStep.DUEBY),
                     .AssignType = WFAssignType.InitiateWF, .AssignedBy = TriggeredBy, .ParticipantList_Log = Participants, .NextParticipant = Participants}
                 SaveObject("WFINSTANCEDETAILS", "ProcessID", objDetails, GetType(IWFinstanceDetails), SaveMode.Insert)
+                LogProcess(objDetails)
                 InstanceDetails.Add(objDetails)
                 Return True
             Catch ex As Exception
@@ -512,6 +513,12 @@ Namespace MelranexWorkflow
                 Return False
             End Try
         End Function
+
+        ''' <summary>The step reached, in the log the history reads (WFINSTANCEDDETAILS_LOG: names, not ids).</summary>
+        Friend Shared Sub LogProcess(ByVal objDetails As WFinstanceDetails)
+            Execute("INSERT INTO WFINSTANCEDDETAILS_LOG (PROCESSID,INSTANCEID,STEPNAME,STEPINSTRUCTIONS,PARTICIPANTLIST,ASSIGNEDDATE) SELECT @P,@I,@S,@SI,DBO.GETNAMELIST(@PA),@DT",
+                    "P", objDetails.ProcessID, "I", objDetails.InstanceID, "S", objDetails.StepName_Log, "SI", objDetails.StepInstructions_Log, "PA", objDetails.ParticipantList_Log, "DT", objDetails.AssignedDate)
+        End Sub
 
         Public Function CancelledWorkflow() As Boolean
             Try
@@ -617,6 +624,7 @@ Namespace MelranexWorkflow
         Public Function DelegateTaskTo(ByVal ProcessID As Integer, ByVal FromUser As String, ByVal ToUser As String) As Boolean
             Try
                 Execute("UPDATE WFINSTANCEDETAILS SET DELEGATEDTO=@TO,DELEGATEDBY=@BY WHERE PROCESSID=@P", "TO", ToUser, "BY", FromUser, "P", ProcessID)
+                Execute("UPDATE WFINSTANCEDDETAILS_LOG SET DELEGATION=DBO.GETNAMELIST(@TO) WHERE PROCESSID=@P", "TO", ToUser, "P", ProcessID)
                 Return True
             Catch ex As Exception
                 WriteLog(ex.ToString)
@@ -644,6 +652,9 @@ Namespace MelranexWorkflow
                 UserFullname = CStr(objDB.cmdExecuteScalar("SELECT USERNAME FROM USERMASTER WHERE USERID='" & Replace(ActionBy, "'", "''") & "'", True) & "")
                 ActionBy_Log = UserFullname
                 SaveObject("WFUSERACTIONS", "UserActionID", Me, GetType(IWFuserActions), SaveMode.Insert)
+                Execute("INSERT INTO WFUSERACTIONS_LOG (USERACTIONID,PROCESSID,TRANSITIONNAME,ACTIONBY,ACTIONDATE,COMMENTS,ATTACHDOCSID,ATTACHDOCSNAME) VALUES (@U,@P,@T,@B,@D,@C,@A,@AN)",
+                        "U", UserActionID, "P", ProcessID, "T", TransitionName_Log, "B", ActionBy_Log, "D", ActionDate, "C", Comments, "A", AttachDocsID, "AN", AttachDocsName_Log)
+                Execute("UPDATE WFINSTANCEDDETAILS_LOG SET DAYSTAKEN=DATEDIFF(DAY,ASSIGNEDDATE,GETDATE()) WHERE PROCESSID=@P", "P", ProcessID)
 
                 Dim intActed As Integer = QueryTable("SELECT DISTINCT ACTIONBY FROM WFUSERACTIONS WHERE PROCESSID=@P AND TRANSID=@T", "P", ProcessID, "T", TransID).Rows.Count
                 Select Case objTrans.TRANSOCCURSWHEN
@@ -667,6 +678,7 @@ Namespace MelranexWorkflow
                         .AssignType = AssignType, .AssignedBy = ActionBy, .ParticipantList_Log = NextParticipants, .NextParticipant = NextParticipants,
                         .Subject = objTrans.SUBJECT, .Message = objTrans.MESSAGE}
                     SaveObject("WFINSTANCEDETAILS", "ProcessID", objDetails, GetType(IWFinstanceDetails), SaveMode.Insert)
+                    WFInstance.LogProcess(objDetails)
                     Execute("UPDATE WFINSTANCEMASTER SET CURRENTSTEP=@S,CURRENTSTEPNAME=@N,PROCESSID=@P,PARTICIPANTS=@PA WHERE INSTANCEID=@I",
                             "S", objNext.STEPID, "N", objNext.STEPNAME, "P", objDetails.ProcessID, "PA", NextParticipants, "I", InstanceID)
                 End If
