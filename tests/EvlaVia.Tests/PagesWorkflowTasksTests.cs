@@ -138,5 +138,18 @@ namespace EvlaVia.Tests
             string report = WebUtility.HtmlDecode(Get("ShowReport.aspx?reportName=AReport1"));   // the user's actions by workflow and step (WF_REPORTS 1)
             Assert.Matches("data-field=\"WFNAME\">Check WF00000917</td><td data-field=\"STEPNAME\">Check it</td><td data-field=\"PROCESSCOUNT\">1<", report);
         }
+
+        [Fact]
+        public void TheApiListsTheWorkflowsWaitingForAUserAndThoseHeManages()
+        {
+            string instance = Start("WF00000918", "ST00000918", "TR00000918");
+            Sql("UPDATE WFINSTANCEDETAILS SET DELEGATEDTO = 'UR0011' WHERE INSTANCEID = " + instance);   // the step handed on
+            string token = http.GetStringAsync(site.Url + "ApiToken.ashx?UserID=UR0001&UserName=ADMIN").Result.Trim();
+            string mine = http.GetStringAsync(site.Url + "MelranexAPI/WorkFlowList?TokenID=" + token + "&Mode=0").Result;   // WF_FILLWORKFLOW 0
+            string managed = http.GetStringAsync(site.Url + "MelranexAPI/WorkFlowList?TokenID=" + token + "&Mode=2").Result;
+            Assert.DoesNotContain("Check WF00000918", mine);                      // delegated away: no longer waiting for him
+            Assert.Contains("<InstanceID>" + instance + "</InstanceID>", managed); // he manages it
+            Assert.Contains("<Participants>REVIEWER</Participants>", managed);   // the step now waits for the delegate
+        }
     }
 }
