@@ -298,6 +298,7 @@ Partial Public Class frmgdpict_scanner
         strscanmode = dr("SCANMODE").ToString
         strdpi = dr("QUALITY").ToString
         strfileformat = dr("FILEFORMAT").ToString
+        cmbFileFormat.EditValue = strfileformat
         strpapersize = dr("PAPERSIZE").ToString
         strfilling_profile = dr("FILLING_PROFILE").ToString
         strfilling_manual = dr("FILLING_MANUAL").ToString
@@ -345,6 +346,7 @@ Partial Public Class frmgdpict_scanner
             PropProfSim.ObjDB = objdb
             PropProfSim.createDSFl_prof()
             If dtADR.Columns.Count = 0 Then createTableADR()
+            AddComboItems()
             FillScanJobs()
             If dsScan_Setting.Tables(0).Rows.Count > 0 Then
                 Dim drr() As DataRow = dsScan_Setting.Tables(0).Select("SCAN_SETTING_ID='" & CStr(objUserDefaults.GetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.ScanSetting, Nothing) & "").Replace("'", "''") & "'")

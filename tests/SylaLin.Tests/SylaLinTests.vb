@@ -56,7 +56,7 @@ Public Class SylaLinTests
     End Sub
 
     ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page.
-    <Fact(Skip:="the scan saves page 1 and asks what next; after scan more, the blank page opens document 2 and BatchScan stops in its Catch: getExtension finds strfileformat empty (the job's FILEFORMAT was not taken up) and EndsWith(Nothing) throws")>
+    <Fact>
     Public Sub AScanOfThreePagesSplitsAtTheBlankPageIntoTwoDocuments()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "sylalin-scan-" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(dir)
