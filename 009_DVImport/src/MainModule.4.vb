@@ -11,6 +11,9 @@ Partial Public Module MainModule
     ''' Must hold a "CONTAINER" table before fillcontainer is called, since rows are appended to it.
     ''' </summary>
     Public dsFile As DataSet
+    ''' <summary>Set by the scanning station (013) around clsFile.Import; the import then lists in arrScanFilesImported the names (without extension) of the files it filed.</summary>
+    Public blnScan As Boolean
+    Public arrScanFilesImported As New ArrayList
     ''' <summary>
     ''' Base folder for default downloads. DownloadFile replaces it with the system temp folder plus
     ''' "Melranex" when the configured folder cannot be prepared.

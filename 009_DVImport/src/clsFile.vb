@@ -25,6 +25,7 @@ Public Class clsFile
         Dim db As clsSQLDBOperation = If(objFileDB, objDB)
         Dim ds As DataSet = If(dsImport, dsFile)
         strMaxFileID = ""
+        arrScanFilesImported.Clear()
         For Each drFolder As DataRow In ds.Tables("FOLDERSTRUCTURE").Select("", "PARENTFOLDERPATH")
             Try
                 MakeFolder(db, drFolder("PARENTFOLDERPATH").ToString, Path.GetFileName(drFolder("DESTINATIONFOLDERPATH").ToString), drFolder("PROFID"))
@@ -66,6 +67,7 @@ Public Class clsFile
                 Dim arrOutput As New ArrayList
                 db.storeProcedureNonQuery("NEWFILE", arrNames, arrValues, arrDirections, arrOutput, arrTypes, arrSizes)
                 If String.Compare(arrOutput(0).ToString, strMaxFileID) > 0 Then strMaxFileID = arrOutput(0).ToString.Trim
+                If blnScan Then arrScanFilesImported.Add(Path.GetFileNameWithoutExtension(drFile("FILENAME").ToString))
             Catch ex As Exception
                 WriteLogError(LogLocation.Client, ex)
             End Try

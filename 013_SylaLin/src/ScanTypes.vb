@@ -71,14 +71,11 @@ End Enum
 Partial Public Class frmgdpict_scanner
     Private iScan_OCR_apnd As Integer = -1
     Private blnStatusScan As Boolean
-    Private blnScan As Boolean
     Private blnDelete As Boolean
     Private strscan_filename As String
     ''' <summary>The saved folder searches, joined with "|" (SAVE_DTFOLDERSEARCH).</summary>
     Private FolderSearch As String
     Private iScanner_LeftPanel_WD As Integer
-    ''' <summary>The names of the documents that the last import filed.</summary>
-    Private arrScanFilesImported As New ArrayList
     Private frmDelYesNo As frmYesNo
     ''' <summary>The last ten folder searches and file names typed (column DOCNAME), for the drop-downs.</summary>
     Private dtfoldersrch As DataTable = NameList("FOLDERSEARCH")
@@ -334,9 +331,9 @@ Partial Public Class frmgdpict_scanner
             setFolders()
             If Not dsscan.Tables.Contains("MASTER") Then
                 Dim m As DataTable = dsscan.Tables.Add("MASTER")
-                m.Columns.Add("DOCID", GetType(Integer)) : m.Columns.Add("DOCNAME") : m.Columns.Add("ORDERID", GetType(Double))
+                m.Columns.Add("DOCID") : m.Columns.Add("DOCNAME") : m.Columns.Add("ORDERID", GetType(Double))
                 Dim c As DataTable = dsscan.Tables.Add("CHILD")
-                c.Columns.Add("PAGEID", GetType(Integer)) : c.Columns.Add("DOCID", GetType(Integer)) : c.Columns.Add("ORDERID", GetType(Double)) : c.Columns.Add("FILENAME")
+                c.Columns.Add("PAGEID", GetType(Integer)) : c.Columns.Add("DOCID") : c.Columns.Add("ORDERID", GetType(Double)) : c.Columns.Add("FILENAME")
             End If
             sylaLin.MasterTableName = "MASTER" : sylaLin.ChildTableName = "CHILD"
             sylaLin.MasterTablePKName = "DOCID" : sylaLin.ChildTablePKName = "PAGEID"
@@ -372,5 +369,6 @@ Partial Public Class frmgdpict_scanner
         blnscanstart = True
         BatchScan()
         blnscanstart = False
+        enable_Disable_Import(0)
     End Sub
 End Class

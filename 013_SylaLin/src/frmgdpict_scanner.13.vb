@@ -354,7 +354,7 @@ Partial Public Class frmgdpict_scanner
 
                 ' Pages are ordered by ORDERID so the output file keeps the gallery's page order.
                 dsRows = From N In dsr_filedtl Where N("DOCID") = intCurDocId Select N Order By N("ORDERID")
-                dsRows_tif = From N As DataRow In DtFlProf Where CInt(N.Field(Of Integer)("DOCID")) = intCurDocId Select N
+                dsRows_tif = From N As DataRow In DtFlProf Where CInt(N("DOCID")) = intCurDocId Select N
 
                 ' strFLwithExt ends up as the output file name of this document and is reused by
                 ' every page writer below.

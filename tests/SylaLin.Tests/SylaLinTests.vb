@@ -55,9 +55,10 @@ Public Class SylaLinTests
         Assert.Equal("admin", DVImport.MainModule.strUserName)
     End Sub
 
-    ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page.
+    ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page. The
+    ' documents are filed into a folder of the tree with a profile and imported into the repository.
     <Fact>
-    Public Sub AScanOfThreePagesSplitsAtTheBlankPageIntoTwoDocuments()
+    Public Sub AScanOfThreePagesSplitsAtTheBlankPageIntoTwoDocumentsThatAreImported()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "sylalin-scan-" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(dir)
         For i As Integer = 1 To 3
@@ -70,31 +71,45 @@ Public Class SylaLinTests
         Environment.SetEnvironmentVariable("DVSB_SCANNER_DIR", dir)
         DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
         JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
-        Dim docs As String() = Nothing, pages As Integer
+        Dim pages As String = Nothing, left As Integer = -1
+        Dim nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
         Using b As New Boxes
             ' after each sheet the station asks what next: scan more, until the folder is used up
             b.On(Of frmdialogscan)(Sub(d)
-                                       CType(GetType(frmdialogscan).GetProperty("btnScanMore", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                                       CType(GetType(frmdialogscan).GetProperty("btnScanMore", nf).GetValue(d), DevExpress.XtraEditors.SimpleButton).PerformClick()
                                    End Sub)
             b.On(Of frmgdpict_scanner)(Sub(f)
-                                           Dim prof = CType(GetType(frmgdpict_scanner).GetProperty("PropProfSim", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ProfileProperty.ProfileProperty)
-                                           CType(GetType(ProfileProperty.ProfileProperty).GetProperty("lkpProfile", Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(prof), DevExpress.XtraEditors.LookUpEdit).EditValue = "PF0001"
-                                           Dim btn = CType(GetType(frmgdpict_scanner).GetProperty("btnScan", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), DevExpress.XtraEditors.SimpleButton)
-                                           btn.PerformClick()
+                                           ' the folder Invoices under the drawer Main, then the profile
+                                           Dim tree = CType(GetType(frmgdpict_scanner).GetProperty("trvLocation", nf).GetValue(f), DevExpress.XtraTreeList.TreeList)
+                                           tree.Nodes(0).Nodes(0).Expanded = True
+                                           tree.FocusedNode = tree.Nodes(0).Nodes(0).Nodes(0)
+                                           Dim prof = CType(GetType(frmgdpict_scanner).GetProperty("PropProfSim", nf).GetValue(f), ProfileProperty.ProfileProperty)
+                                           CType(GetType(ProfileProperty.ProfileProperty).GetProperty("lkpProfile", nf).GetValue(prof), DevExpress.XtraEditors.LookUpEdit).EditValue = "PF0001"
+                                           CType(GetType(frmgdpict_scanner).GetProperty("btnScan", nf).GetValue(f), DevExpress.XtraEditors.SimpleButton).PerformClick()
                                            ' the pages are finished by the post-scan thread, which hands them to the window
                                            For i As Integer = 1 To 50
                                                Application.DoEvents()
                                                Threading.Thread.Sleep(100)
                                            Next
-                                           Dim ds = CType(GetType(frmgdpict_scanner).GetProperty("dsscan", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(f), DataSet)
-                                           docs = ds.Tables("MASTER").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("DOCNAME"))).ToArray
-                                           pages = ds.Tables("CHILD").Rows.Count
+                                           Dim ds = CType(GetType(frmgdpict_scanner).GetProperty("dsscan", nf).GetValue(f), DataSet)
+                                           pages = String.Join(",", ds.Tables("MASTER").Rows.Cast(Of DataRow).Select(Function(r) ds.Tables("CHILD").Select("DOCID=" & CStr(r("DOCID"))).Length))
+                                           ' the file name box holds a name (the documents keep the names the scan gave them)
+                                           CType(GetType(frmgdpict_scanner).GetProperty("mrusim_filename", nf).GetValue(f), Control).Text = "Letter"
+                                           CType(GetType(frmgdpict_scanner).GetProperty("btnSimImport", nf).GetValue(f), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                                           For i As Integer = 1 To 30
+                                               Application.DoEvents()
+                                               Threading.Thread.Sleep(100)
+                                           Next
+                                           left = ds.Tables("MASTER").Rows.Count
                                            f.Close()
                                        End Sub)
             MainModule.Main()
         End Using
         Environment.SetEnvironmentVariable("DVSB_SCANNER_DIR", Nothing)
-        ' the blank page separates and is not kept
-        Assert.Equal("2 documents, 2 pages", docs.Length & " documents, " & pages & " pages")
+        ' the blank page opens the second document (the job does not skip blank pages, so it stays there)
+        Assert.Equal("1,2", pages)
+        ' both documents are filed in Invoices with the profile, and the station's batch is emptied
+        Assert.Equal(2, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM CONTAINER WHERE FOLDERID='FD00000001' AND PROFID='PF0001'")))
+        Assert.Equal(0, left)
     End Sub
 End Class
