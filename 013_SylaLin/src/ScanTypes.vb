@@ -280,8 +280,17 @@ Partial Public Class frmgdpict_scanner
         Dim ds As New DataSet
         objdb.cmdDataset("SELECT * FROM SCAN_SETTING ORDER BY SCANSETTINGNAME", ds, "DTSCANSETTING")
         ds.Tables("DTSCANSETTING").PrimaryKey = New DataColumn() {ds.Tables("DTSCANSETTING").Columns("SCAN_SETTING_ID")}
-        For Each t As String In {"DTSCAN_BARCODE", "DTSCAN_BARCODEMAP"}
-            If dsScan_Setting.Tables.Contains(t) Then ds.Merge(dsScan_Setting.Tables(t)) Else ds.Tables.Add(t)
+        ' the job's barcodes and the barcode values mapped to profile properties, as the scan-job dialog fills them
+        For Each t As String() In {New String() {"DTSCAN_BARCODE", "SCAN_SETTING_ID", "BARCODEID", "BARCODENAME", "DATATYPE", "RULE"},
+                                   New String() {"DTSCAN_BARCODEMAP", "SCANSETTINGID", "PROFILEID", "PROPERTYID", "BARCODE_VALUES", "PASSON", "MAPPEDID"}}
+            If dsScan_Setting.Tables.Contains(t(0)) Then
+                ds.Merge(dsScan_Setting.Tables(t(0)))
+            Else
+                Dim dt As DataTable = ds.Tables.Add(t(0))
+                For Each c As String In t.Skip(1)
+                    dt.Columns.Add(c)
+                Next
+            End If
         Next
         dsScan_Setting = ds
     End Sub

@@ -14,7 +14,7 @@ Partial Public NotInheritable Class SqlServerFixture
             "INSERT INTO PROPERTIES (PROPERTYID,PROPERTYNAME,DATATYPE) VALUES ('PR0001','Customer','Text')",
             "INSERT INTO PROFILEPROPERTIES (PROFILEID,PROPERTYID,REQUIREDFIELD,SEQUENCE) VALUES ('PF0001','PR0001',0,1)",
             "INSERT INTO SCAN_SETTING (SCAN_SETTING_ID,SCANSETTINGNAME,OWNER,SCANFROM,SCANNER,SCANMODE,QUALITY,PAPERSIZE,FILEFORMAT,FEEDER,FILE_SEPTR,[OPTION],FILLING_MANUAL,DEF_FILE_NAME) " &
-            "VALUES ('SC000001','Feeder, blank page splits','UR0001','SCANNER','Folder scanner','0','0','0','.TIF',1,0,'99','True','-1')"}
+            "VALUES ('SC000001','Feeder, blank page splits','UR0001','SCANNER','Folder scanner','Black and white','Fast (100 dpi)','A4','TIFF- LZW (*.tif)',1,0,'99','True','-1')"}
             Exec(c, sql)
         Next
     End Sub
@@ -111,5 +111,47 @@ Public Class SylaLinTests
         ' both documents are filed in Invoices with the profile, and the station's batch is emptied
         Assert.Equal(2, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM CONTAINER WHERE FOLDERID='FD00000001' AND PROFID='PF0001'")))
         Assert.Equal(0, left)
+    End Sub
+
+    ' A new scan job made in the scan-job dialog (copied from the feeder job, switched to the flatbed) is saved and
+    ' shown again, as saved, when the dialog is opened anew.
+    <Fact>
+    Public Sub AScanJobIsSavedAndLoadedThroughTheScanJobDialog()
+        DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
+        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
+        Dim nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+        Dim opened As Integer = 0, shown As String = Nothing
+        Dim c = Function(f As Form, n As String) CType(f.GetType().GetProperty(n, nf).GetValue(f), Control)
+        Using b As New Boxes
+            b.On(Of frmNewScanSettings)(Sub(d)
+                                            c(d, "txtnName").Text = "Flatbed letters"
+                                            CType(c(d, "lkpscansettings"), DevExpress.XtraEditors.LookUpEdit).EditValue = "SC000001"
+                                            CType(c(d, "btnOk"), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                                        End Sub)
+            b.On(Of frmScanJobs)(Sub(d)
+                                     opened += 1
+                                     If opened = 1 Then
+                                         CType(c(d, "btnaddjob"), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                                         CType(c(d, "rdgFeeder"), DevExpress.XtraEditors.RadioGroup).SelectedIndex = 1
+                                         CType(c(d, "ChkAutoFile"), DevExpress.XtraEditors.CheckEdit).Checked = False
+                                         CType(c(d, "btnSave"), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                                     Else
+                                         Dim lkp = CType(c(d, "lkpscanjobs"), DevExpress.XtraEditors.LookUpEdit)
+                                         lkp.EditValue = "SC000002"
+                                         shown = lkp.Text & ", feeder option " & CType(c(d, "rdgFeeder"), DevExpress.XtraEditors.RadioGroup).SelectedIndex
+                                     End If
+                                     d.Close()
+                                 End Sub)
+            b.On(Of frmgdpict_scanner)(Sub(f)
+                                           Dim item = CType(GetType(frmgdpict_scanner).GetProperty("tbtnScanSettings", nf).GetValue(f), DevExpress.XtraBars.BarButtonItem)
+                                           item.PerformClick()
+                                           item.PerformClick()
+                                           f.Close()
+                                       End Sub)
+            MainModule.Main()
+        End Using
+        Assert.Equal("Flatbed letters|0|" & CStr(SqlServerFixture.Scalar("SELECT FILEFORMAT FROM SCAN_SETTING WHERE SCAN_SETTING_ID='SC000001'")),
+                     CStr(SqlServerFixture.Scalar("SELECT SCANSETTINGNAME + '|' + CAST(FEEDER AS VARCHAR(5)) + '|' + FILEFORMAT FROM SCAN_SETTING WHERE SCAN_SETTING_ID='SC000002'")))
+        Assert.Equal("Flatbed letters, feeder option 1", shown)
     End Sub
 End Class
