@@ -343,6 +343,7 @@ Partial Public Class frmgdpict_scanner
                 m.Columns.Add("DOCID") : m.Columns.Add("DOCNAME") : m.Columns.Add("ORDERID", GetType(Double))
                 Dim c As DataTable = dsscan.Tables.Add("CHILD")
                 c.Columns.Add("PAGEID", GetType(Integer)) : c.Columns.Add("DOCID") : c.Columns.Add("ORDERID", GetType(Double)) : c.Columns.Add("FILENAME")
+                m.PrimaryKey = {m.Columns("DOCID")} : c.PrimaryKey = {c.Columns("PAGEID")}
             End If
             sylaLin.MasterTableName = "MASTER" : sylaLin.ChildTableName = "CHILD"
             sylaLin.MasterTablePKName = "DOCID" : sylaLin.ChildTablePKName = "PAGEID"
@@ -379,5 +380,93 @@ Partial Public Class frmgdpict_scanner
         BatchScan()
         blnscanstart = False
         enable_Disable_Import(0)
+    End Sub
+End Class
+
+Partial Public Class frmgdpict_scanner
+    ''' <summary>
+    ''' An image tool of the ribbon: in page view on the page shown, in the thumbnails on the selected pages. Each page is
+    ''' changed by the GdPicture call, saved as the page's next file (ShowPageAfterChanges) and its thumbnail redrawn.
+    ''' </summary>
+    Private Sub EditPages(ByVal tool As Func(Of Integer, GdPicture10.GdPictureStatus))
+        Try
+            WaitCursor()
+            Dim ids As New ArrayList
+            If tbtnPageView.Checked Then
+                If Main_image_id = 0 Then Exit Sub
+                tool(Main_image_id)
+                GdViewer1.DisplayFromGdPictureImage(Main_image_id)
+                ShowPageAfterChanges()
+                ids.Add(iCurrtentPageID)
+            Else
+                For Each p As DVImageViewer.DVViewer.PageDetails In sylaLin.GetSelectedPageInfo
+                    strCurrentfilename = p.FileName
+                    iCurrtentPageID = p.PageId
+                    Main_image_id = oGdPictureImaging.CreateGdPictureImageFromFile(p.FileName)
+                    If Main_image_id = 0 Then Continue For
+                    tool(Main_image_id)
+                    ShowPageAfterChanges()
+                    oGdPictureImaging.ReleaseGdPictureImage(Main_image_id)
+                    Main_image_id = 0
+                    ids.Add(p.PageId)
+                Next
+            End If
+            If ids.Count > 0 Then
+                sylaLin.UpdateImage(ids)
+                SetBlns()
+            End If
+        Catch ex As Exception
+            GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
+        Finally
+            DefaultCursorSB()
+        End Try
+    End Sub
+
+    Private Sub tbtnNegate_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnNegate.ItemClick
+        EditPages(AddressOf oGdPictureImaging.FxNegative)
+    End Sub
+
+    Private Sub tbtnGrayS_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnGrayS.ItemClick
+        EditPages(AddressOf oGdPictureImaging.ConvertTo8BppGrayScale)
+    End Sub
+
+    Private Sub tbtnBnW_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnBnW.ItemClick
+        EditPages(AddressOf oGdPictureImaging.ConvertTo1Bpp)
+    End Sub
+
+    Private Sub tbtnDeskew_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnDeskew.ItemClick, tbtnDeskewPg.ItemClick
+        EditPages(AddressOf oGdPictureImaging.AutoDeskew)
+    End Sub
+
+    ''' <summary>The page view's zoom: actual size, fit to the width, the height or the whole page.</summary>
+    Private Sub tbtnZoomModes_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnActualSize.ItemClick, tbtnFitWidth.ItemClick, tbtnFitHeight.ItemClick, tbtnfitpage.ItemClick
+        If e.Item Is tbtnActualSize Then
+            GdViewer1.ZoomMode = GdPicture10.ViewerZoomMode.ZoomMode100
+        ElseIf e.Item Is tbtnFitWidth Then
+            GdViewer1.ZoomMode = GdPicture10.ViewerZoomMode.ZoomModeWidthViewer
+        ElseIf e.Item Is tbtnFitHeight Then
+            GdViewer1.ZoomMode = GdPicture10.ViewerZoomMode.ZoomModeHeightViewer
+        Else
+            GdViewer1.ZoomMode = GdPicture10.ViewerZoomMode.ZoomModeFitToViewer
+        End If
+    End Sub
+
+    ''' <summary>The page view's mouse: zoom, pan or select an area.</summary>
+    Private Sub tbtnMouseModes_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnZoom.ItemClick, tbtnpan.ItemClick, tbtnAreaSelection.ItemClick
+        If e.Item Is tbtnZoom Then
+            GdViewer1.MouseMode = GdPicture10.ViewerMouseMode.ViewerMouseModeZoom
+        ElseIf e.Item Is tbtnpan Then
+            GdViewer1.MouseMode = GdPicture10.ViewerMouseMode.MouseModePan
+        Else
+            GdViewer1.MouseMode = GdPicture10.ViewerMouseMode.MouseModeAreaSelection
+        End If
+    End Sub
+
+    Private Sub tbtnNextDoc_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnNextDoc.ItemClick
+        NextDoc(True)
+    End Sub
+
+    Private Sub tbtnPrevDoc_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnPrevDoc.ItemClick
+        PrevDoc(True)
     End Sub
 End Class

@@ -39,6 +39,7 @@ namespace GdPicture10
         {
             try
             {
+                filePath = ImageStore.LocalPath(filePath);
                 if (!File.Exists(filePath)) { Set(GdPictureStatus.FileNotFound); return 0; }
                 using (var fs = File.OpenRead(filePath)) { var s = ImageStore.Load(fs); Set(GdPictureStatus.OK); return ImageStore.Add(s); }
             }
@@ -327,6 +328,7 @@ namespace GdPicture10
             var s = Img(imageID); if (s == null) return stat;
             try
             {
+                filePath = ImageStore.LocalPath(filePath, true);
                 var bmp = s.Current;
                 var toSave = (bmp.PixelFormat & PixelFormat.Indexed) != 0 && !format.Equals(ImageFormat.Png) ? ImageStore.ToArgb(bmp) : bmp;
                 if (format.Equals(ImageFormat.Jpeg))

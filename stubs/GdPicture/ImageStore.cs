@@ -82,6 +82,16 @@ namespace GdPicture10
         }
 
         // An editable 32-bit copy: palette images cannot be drawn on through GDI+.
+        // The callers name files the Windows way ('\' between folders): here with the platform's separator. A file
+        // to write goes into its folder, made where missing (the station keeps an edited page in a folder of its own).
+        public static string LocalPath(string path, bool write = false)
+        {
+            if (Path.DirectorySeparatorChar != '\\') path = path.Replace('\\', Path.DirectorySeparatorChar);
+            var dir = write ? Path.GetDirectoryName(path) : null;
+            if (!string.IsNullOrEmpty(dir)) Directory.CreateDirectory(dir);
+            return path;
+        }
+
         public static Bitmap ToArgb(Bitmap src)
         {
             var b = new Bitmap(src.Width, src.Height, PixelFormat.Format32bppArgb);
@@ -98,7 +108,7 @@ namespace GdPicture10
     {
         public static void Save(IList<Bitmap> pages, string path)
         {
-            using (var fs = new FileStream(path, FileMode.Create, FileAccess.Write))
+            using (var fs = new FileStream(ImageStore.LocalPath(path, true), FileMode.Create, FileAccess.Write))
             using (var w = new BinaryWriter(fs))
             {
                 w.Write((byte)'I'); w.Write((byte)'I'); w.Write((ushort)42);

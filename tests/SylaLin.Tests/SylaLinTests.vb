@@ -55,20 +55,76 @@ Public Class SylaLinTests
         Assert.Equal("admin", DVImport.MainModule.strUserName)
     End Sub
 
-    ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page. The
-    ' documents are filed into a folder of the tree with a profile and imported into the repository.
-    <Fact>
-    Public Sub AScanOfThreePagesSplitsAtTheBlankPageIntoTwoDocumentsThatAreImported()
+    ' The scanner stand-in's folder (DVSB_SCANNER_DIR): white pages with a line of text and a red square, page 2 blank.
+    Private Shared Sub ScannerFolder(ByVal n As Integer)
         Dim dir As String = Path.Combine(Path.GetTempPath(), "sylalin-scan-" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(dir)
-        For i As Integer = 1 To 3
+        For i As Integer = 1 To n
             Using b As New Drawing.Bitmap(200, 260), g = Drawing.Graphics.FromImage(b)
                 g.Clear(Drawing.Color.White)
-                If i <> 2 Then g.DrawString("Page " & i & " of the scan", New Drawing.Font("DejaVu Sans", 14), Drawing.Brushes.Black, 10, 40)
+                If i <> 2 Then
+                    g.DrawString("Page " & i & " of the scan", New Drawing.Font("DejaVu Sans", 14), Drawing.Brushes.Black, 10, 40)
+                    g.FillRectangle(Drawing.Brushes.Red, 150, 200, 40, 40)
+                End If
                 b.Save(Path.Combine(dir, i & ".png"), Drawing.Imaging.ImageFormat.Png)
             End Using
         Next
         Environment.SetEnvironmentVariable("DVSB_SCANNER_DIR", dir)
+    End Sub
+
+    ' The page ticked in the thumbnails is edited by the ribbon's image tools: negated (kept as the page's next file),
+    ' then made grey, then black-and-white.
+    <Fact>
+    Public Sub TheImageToolsEditTheSelectedPage()
+        ScannerFolder(1)
+        DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
+        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
+        Dim nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+        Dim before As String = Nothing, negated As String = Nothing, colours As New List(Of String)
+        Using b As New Boxes
+            b.On(Of frmdialogscan)(Sub(d) CType(GetType(frmdialogscan).GetProperty("btnScanMore", nf).GetValue(d), DevExpress.XtraEditors.SimpleButton).PerformClick())
+            b.On(Of frmgdpict_scanner)(Sub(f)
+                                           Dim item = Function(n As String) CType(GetType(frmgdpict_scanner).GetProperty(n, nf).GetValue(f), DevExpress.XtraBars.BarItem)
+                                           Dim prof = CType(GetType(frmgdpict_scanner).GetProperty("PropProfSim", nf).GetValue(f), ProfileProperty.ProfileProperty)
+                                           CType(GetType(ProfileProperty.ProfileProperty).GetProperty("lkpProfile", nf).GetValue(prof), DevExpress.XtraEditors.LookUpEdit).EditValue = "PF0001"
+                                           CType(GetType(frmgdpict_scanner).GetProperty("btnScan", nf).GetValue(f), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                                           For i As Integer = 1 To 30
+                                               Application.DoEvents()
+                                               Threading.Thread.Sleep(100)
+                                           Next
+                                           Dim page As DataRow = CType(GetType(frmgdpict_scanner).GetProperty("dsscan", nf).GetValue(f), DataSet).Tables("CHILD").Rows(0)
+                                           before = CStr(page("FILENAME"))
+                                           ' the user ticks the page in the thumbnails
+                                           Dim viewer = CType(GetType(frmgdpict_scanner).GetProperty("sylaLin", nf).GetValue(f), DVImageViewer.DVViewer)
+                                           CType(GetType(DVImageViewer.DVViewer).GetProperty("mainGallery", nf).GetValue(viewer), DevExpress.XtraBars.Ribbon.GalleryControl).Gallery.Groups(0).Items(0).Checked = True
+                                           item("tbtnNegate").PerformClick()
+                                           negated = CStr(page("FILENAME"))
+                                           Dim square = Function() As Drawing.Color
+                                                            Using bmp As New Drawing.Bitmap(New MemoryStream(File.ReadAllBytes(CStr(page("FILENAME")).Replace("\", "/"))))
+                                                                Return bmp.GetPixel(170, 220)
+                                                            End Using
+                                                        End Function
+                                           colours.Add(square().Name)
+                                           For Each tool As String In {"tbtnGrayS", "tbtnBnW"}
+                                               item(tool).PerformClick()
+                                               Dim c As Drawing.Color = square()
+                                               colours.Add(If(c.R = c.G AndAlso c.G = c.B, "grey " & If(c.R = 0 OrElse c.R = 255, "black or white", "shade"), c.Name))
+                                           Next
+                                           f.Close()
+                                       End Sub)
+            MainModule.Main()
+        End Using
+        Environment.SetEnvironmentVariable("DVSB_SCANNER_DIR", Nothing)
+        Assert.NotEqual(before, negated)
+        ' red turned cyan, then a shade of grey, then black or white
+        Assert.Equal({"ff00ffff", "grey shade", "grey black or white"}, colours.ToArray)
+    End Sub
+
+    ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page. The
+    ' documents are filed into a folder of the tree with a profile and imported into the repository.
+    <Fact>
+    Public Sub AScanOfThreePagesSplitsAtTheBlankPageIntoTwoDocumentsThatAreImported()
+        ScannerFolder(3)
         DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
         JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
         Dim pages As String = Nothing, left As Integer = -1
