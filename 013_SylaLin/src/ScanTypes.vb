@@ -470,3 +470,16 @@ Partial Public Class frmgdpict_scanner
         PrevDoc(True)
     End Sub
 End Class
+
+Partial Public Class frmgdpict_scanner
+    ''' <summary>The OCR menu: the language of the button pressed (its caption) is checked for its recognition data and taken.</summary>
+    Private Sub popbtnOCR_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles popbtnOCRArabic.ItemClick, popbtnOCRBulgarian.ItemClick, popbtnOCRCatalan.ItemClick, popbtnOCRChinese_Sim.ItemClick, popbtnOCRChinese_Tra.ItemClick, popbtnOCRCroatian.ItemClick, popbtnOCRCzech.ItemClick, popbtnOCRDanish_Frak.ItemClick, popbtnOCRDanish_Stan.ItemClick, popbtnOCRDutch.ItemClick, popbtnOCREnglish.ItemClick, popbtnOCRFinnish.ItemClick, popbtnOCRFranktur.ItemClick, popbtnOCRFrench.ItemClick, popbtnOCRGerman.ItemClick, popbtnOCRGreek.ItemClick, popbtnOCRHebrew.ItemClick, popbtnOCRHindi.ItemClick, popbtnOCRHungarian.ItemClick, popbtnOCRIndonesian.ItemClick, popbtnOCRItalian.ItemClick, popbtnOCRJapanese.ItemClick, popbtnOCRKorean.ItemClick, popbtnOCRLatvian.ItemClick, popbtnOCRLithuanian.ItemClick, popbtnOCRNorwegian.ItemClick, popbtnOCRPolish.ItemClick, popbtnOCRPortuguese.ItemClick, popbtnOCRRomaian.ItemClick, popbtnOCRRussian.ItemClick, popbtnOCRSerbian.ItemClick, popbtnOCRSlovak_Frak.ItemClick, popbtnOCRSlovak_Stan.ItemClick, popbtnOCRSlovenian.ItemClick, popbtnOCRSpanish.ItemClick, popbtnOCRSwedish.ItemClick, popbtnOCRTagalog.ItemClick, popbtnOCRThai.ItemClick, popbtnOCRUkrainian.ItemClick, popbtnOCRVietnamese.ItemClick, tbtnTurkish.ItemClick
+        Try
+            If Not IO.Directory.Exists(Application.StartupPath & "\OCR") Then IO.Directory.CreateDirectory(Application.StartupPath & "\OCR")
+            Check_OCR_langauage(e.Item.Caption)
+        Catch ex As Exception
+            CType(e.Item, DevExpress.XtraBars.BarButtonItem).Down = False
+            GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
+        End Try
+    End Sub
+End Class

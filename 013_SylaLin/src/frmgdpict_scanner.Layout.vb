@@ -786,6 +786,49 @@ Partial Class frmgdpict_scanner
         Me.popmnuOCRLang.ItemLinks.Add(Me.popbtnOCRGerman)
         Me.popmnuOCRLang.ItemLinks.Add(Me.popbtnOCRFranktur)
         Me.popmnuOCRLang.ItemLinks.Add(Me.popbtnOCREnglish)
+        ' the OCR menu's languages, captioned with the names the OCR language check takes
+        Me.popbtnOCRArabic.Caption = "ARABIC" : Me.popbtnOCRArabic.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRBulgarian.Caption = "BULGARIAN" : Me.popbtnOCRBulgarian.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRCatalan.Caption = "CATALAN" : Me.popbtnOCRCatalan.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRChinese_Sim.Caption = "CHINESE-SIMPLIFIED" : Me.popbtnOCRChinese_Sim.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRChinese_Tra.Caption = "CHINESE-TRADITIONAL" : Me.popbtnOCRChinese_Tra.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRCroatian.Caption = "CROATIAN" : Me.popbtnOCRCroatian.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRCzech.Caption = "CZECH" : Me.popbtnOCRCzech.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRDanish_Frak.Caption = "DANISH-FRAKTUR" : Me.popbtnOCRDanish_Frak.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRDanish_Stan.Caption = "DANISH" : Me.popbtnOCRDanish_Stan.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRFinnish.Caption = "FINNISH" : Me.popbtnOCRFinnish.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRGreek.Caption = "GREEK" : Me.popbtnOCRGreek.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRHebrew.Caption = "HEBREW" : Me.popbtnOCRHebrew.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRHindi.Caption = "HINDI" : Me.popbtnOCRHindi.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRHungarian.Caption = "HUNGARIAN" : Me.popbtnOCRHungarian.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRIndonesian.Caption = "INDONESIAN" : Me.popbtnOCRIndonesian.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRJapanese.Caption = "JAPANESE" : Me.popbtnOCRJapanese.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRKorean.Caption = "KOREAN" : Me.popbtnOCRKorean.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRLatvian.Caption = "LATVIAN" : Me.popbtnOCRLatvian.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRLithuanian.Caption = "LITHUANIAN" : Me.popbtnOCRLithuanian.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRNorwegian.Caption = "NORWEGIAN" : Me.popbtnOCRNorwegian.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRRomaian.Caption = "ROMANIAN" : Me.popbtnOCRRomaian.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRRussian.Caption = "RUSSIAN" : Me.popbtnOCRRussian.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRSerbian.Caption = "SERBIAN" : Me.popbtnOCRSerbian.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRSlovak_Frak.Caption = "SLOVAK-FRAKTUR" : Me.popbtnOCRSlovak_Frak.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRSlovak_Stan.Caption = "SLOVAK" : Me.popbtnOCRSlovak_Stan.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRSlovenian.Caption = "SLOVENIAN" : Me.popbtnOCRSlovenian.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRSwedish.Caption = "SWEDISH" : Me.popbtnOCRSwedish.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRTagalog.Caption = "TAGALOG" : Me.popbtnOCRTagalog.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRThai.Caption = "THAI" : Me.popbtnOCRThai.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRUkrainian.Caption = "UKRANIAN" : Me.popbtnOCRUkrainian.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRFrench.Caption = "FRENCH" : Me.popbtnOCRFrench.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRItalian.Caption = "ITALIAN" : Me.popbtnOCRItalian.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRDutch.Caption = "DUTCH" : Me.popbtnOCRDutch.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRPortuguese.Caption = "PORTUGUESE" : Me.popbtnOCRPortuguese.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRSpanish.Caption = "SPANISH" : Me.popbtnOCRSpanish.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRVietnamese.Caption = "VIETNAMESE" : Me.popbtnOCRVietnamese.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRPolish.Caption = "POLISH" : Me.popbtnOCRPolish.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRBasque.Caption = "BASQUE" : Me.popbtnOCRBasque.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRGerman.Caption = "GERMAN" : Me.popbtnOCRGerman.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCRFranktur.Caption = "FRAKTUR" : Me.popbtnOCRFranktur.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.popbtnOCREnglish.Caption = "ENGLISH" : Me.popbtnOCREnglish.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
+        Me.tbtnTurkish.Caption = "TURKISH" : Me.tbtnTurkish.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
         Me.PopupMenu2.Manager = Me.BarManager1
         Me.PopupMenu3.Manager = Me.BarManager1
         Me.PopupMenu4.Manager = Me.BarManager1

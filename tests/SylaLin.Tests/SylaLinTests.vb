@@ -210,4 +210,26 @@ Public Class SylaLinTests
                      CStr(SqlServerFixture.Scalar("SELECT SCANSETTINGNAME + '|' + CAST(FEEDER AS VARCHAR(5)) + '|' + FILEFORMAT FROM SCAN_SETTING WHERE SCAN_SETTING_ID='SC000002'")))
         Assert.Equal("Flatbed letters, feeder option 1", shown)
     End Sub
+
+    ' The OCR menu takes the language pressed once its recognition data is here (fetched from this machine's
+    ' tesseract data when missing), and releases the language pressed before.
+    <Fact>
+    Public Sub TheOcrMenuTakesTheLanguagePressed()
+        DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
+        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
+        Dim nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+        Dim taken As New List(Of String)
+        Using b As New Boxes(DialogResult.Yes)
+            b.On(Of frmgdpict_scanner)(Sub(f)
+                                           Dim btn = Function(n As String) CType(GetType(frmgdpict_scanner).GetProperty(n, nf).GetValue(f), DevExpress.XtraBars.BarButtonItem)
+                                           For Each n As String In {"popbtnOCREnglish", "popbtnOCRGerman"}
+                                               btn(n).PerformClick()
+                                               taken.Add(CStr(GetType(frmgdpict_scanner).GetField("ocrLang", nf).GetValue(f)) & " " & btn("popbtnOCREnglish").Down)
+                                           Next
+                                           f.Close()
+                                       End Sub)
+            MainModule.Main()
+        End Using
+        Assert.Equal({"eng True", "deu False"}, taken.ToArray)
+    End Sub
 End Class
