@@ -81,17 +81,17 @@ namespace GdPicture10
             return b;
         }
 
-        // An editable 32-bit copy: palette images cannot be drawn on through GDI+.
-        // The callers name files the Windows way ('\' between folders): here with the platform's separator. A file
-        // to write goes into its folder, made where missing (the station keeps an edited page in a folder of its own).
+        // The callers name files the Windows way ('\' between folders). A file to write goes into its folder, made where
+        // missing (the station keeps an edited page in a folder of its own), as that folder reads on this platform; the
+        // name itself is used as given, so that readers of the same name (System.Drawing, Mono's path mapping) find it.
         public static string LocalPath(string path, bool write = false)
         {
-            if (Path.DirectorySeparatorChar != '\\') path = path.Replace('\\', Path.DirectorySeparatorChar);
-            var dir = write ? Path.GetDirectoryName(path) : null;
+            var dir = write ? Path.GetDirectoryName(path.Replace('\\', Path.DirectorySeparatorChar)) : null;
             if (!string.IsNullOrEmpty(dir)) Directory.CreateDirectory(dir);
             return path;
         }
 
+        // An editable 32-bit copy: palette images cannot be drawn on through GDI+.
         public static Bitmap ToArgb(Bitmap src)
         {
             var b = new Bitmap(src.Width, src.Height, PixelFormat.Format32bppArgb);
