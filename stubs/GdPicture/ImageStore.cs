@@ -81,12 +81,13 @@ namespace GdPicture10
             return b;
         }
 
-        // The callers name files the Windows way ('\' between folders). A file to write goes into its folder, made where
-        // missing (the station keeps an edited page in a folder of its own), as that folder reads on this platform; the
-        // name itself is used as given, so that readers of the same name (System.Drawing, Mono's path mapping) find it.
+        // The callers name files the Windows way ('\' between folders): here with the platform's separator, for reading
+        // and writing alike. A file to write goes into its folder, made where missing (the station keeps an edited page
+        // in a folder of its own).
         public static string LocalPath(string path, bool write = false)
         {
-            var dir = write ? Path.GetDirectoryName(path.Replace('\\', Path.DirectorySeparatorChar)) : null;
+            if (Path.DirectorySeparatorChar != '\\') path = path.Replace('\\', Path.DirectorySeparatorChar);
+            var dir = write ? Path.GetDirectoryName(path) : null;
             if (!string.IsNullOrEmpty(dir)) Directory.CreateDirectory(dir);
             return path;
         }
