@@ -162,10 +162,10 @@ Partial Public Class frmgdpict_scanner
         blnupdatingTracker = False
     End Sub
 
-    ''' <summary>0 enables the page-editing commands and the filing panels, any other value disables them (as enable_disable_Ribbon).</summary>
+    ''' <summary>0 enables the page-editing commands, any other value disables them (as enable_disable_Ribbon); the filing
+    ''' panel stays usable (after an import the callers set its scan button and file name again).</summary>
     Private Sub Enable_DisableAll(ByVal i As Short)
         enable_disable_Ribbon(i)
-        PanelLeft.Enabled = (i = 0)
     End Sub
 End Class
 

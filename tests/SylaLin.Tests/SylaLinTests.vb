@@ -127,7 +127,7 @@ Public Class SylaLinTests
         ScannerFolder(3)
         DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
         JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
-        Dim pages As String = Nothing, left As Integer = -1
+        Dim pages As String = Nothing, left As Integer = -1, again As Boolean
         Dim nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
         Using b As New Boxes
             ' after each sheet the station asks what next: scan more, until the folder is used up
@@ -157,6 +157,7 @@ Public Class SylaLinTests
                                                Threading.Thread.Sleep(100)
                                            Next
                                            left = ds.Tables("MASTER").Rows.Count
+                                           again = CType(GetType(frmgdpict_scanner).GetProperty("btnScan", nf).GetValue(f), Control).CanSelect
                                            f.Close()
                                        End Sub)
             MainModule.Main()
@@ -164,9 +165,11 @@ Public Class SylaLinTests
         Environment.SetEnvironmentVariable("DVSB_SCANNER_DIR", Nothing)
         ' the blank page opens the second document (the job does not skip blank pages, so it stays there)
         Assert.Equal("1,2", pages)
-        ' both documents are filed in Invoices with the profile, and the station's batch is emptied
+        ' both documents are filed in Invoices with the profile
         Assert.Equal(2, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM CONTAINER WHERE FOLDERID='FD00000001' AND PROFID='PF0001'")))
+        ' the station's batch is emptied and the next batch can be scanned
         Assert.Equal(0, left)
+        Assert.True(again)
     End Sub
 
     ' A new scan job made in the scan-job dialog (copied from the feeder job, switched to the flatbed) is saved and
