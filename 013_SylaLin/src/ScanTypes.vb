@@ -318,6 +318,9 @@ Partial Public Class frmgdpict_scanner
         edgefillup_setting = dr("EDGEFILLUP_SETTING").ToString
         blnpost_autodeskew = CBool(Val(dr("POST_AUTODESKEW").ToString))
         dblBlnkPg = Val(dr("SKIPBLANKPAGETHRESH").ToString)
+        ' -1: the job keeps blank pages; else they are skipped at this threshold (the scan reads the window's fields)
+        chkSkpBlnkPg.Checked = dblBlnkPg <> -1
+        If dblBlnkPg <> -1 Then spnBlnkPg.Value = CDec(dblBlnkPg)
         blnsetflnm = False
         setFilename_afterscan(dr, mode)
     End Sub

@@ -13,8 +13,8 @@ Partial Public NotInheritable Class SqlServerFixture
             "INSERT INTO PROFILE (PROFILEID,PROFILENAME,PROFILEDESC,ISLIVE) VALUES ('PF0001','Letter','',0)",
             "INSERT INTO PROPERTIES (PROPERTYID,PROPERTYNAME,DATATYPE) VALUES ('PR0001','Customer','Text')",
             "INSERT INTO PROFILEPROPERTIES (PROFILEID,PROPERTYID,REQUIREDFIELD,SEQUENCE) VALUES ('PF0001','PR0001',0,1)",
-            "INSERT INTO SCAN_SETTING (SCAN_SETTING_ID,SCANSETTINGNAME,OWNER,SCANFROM,SCANNER,SCANMODE,QUALITY,PAPERSIZE,FILEFORMAT,FEEDER,FILE_SEPTR,[OPTION],FILLING_MANUAL,DEF_FILE_NAME) " &
-            "VALUES ('SC000001','Feeder, blank page splits','UR0001','SCANNER','Folder scanner','Black and white','Fast (100 dpi)','A4','TIFF- LZW (*.tif)',1,0,'99','True','-1')"}
+            "INSERT INTO SCAN_SETTING (SCAN_SETTING_ID,SCANSETTINGNAME,OWNER,SCANFROM,SCANNER,SCANMODE,QUALITY,PAPERSIZE,FILEFORMAT,FEEDER,FILE_SEPTR,[OPTION],FILLING_MANUAL,DEF_FILE_NAME,SKIPBLANKPAGETHRESH) " &
+            "VALUES ('SC000001','Feeder, blank page splits','UR0001','SCANNER','Folder scanner','Black and white','Fast (100 dpi)','A4','TIFF- LZW (*.tif)',1,0,'99','True','-1',99)"}
             Exec(c, sql)
         Next
     End Sub
@@ -163,8 +163,8 @@ Public Class SylaLinTests
             MainModule.Main()
         End Using
         Environment.SetEnvironmentVariable("DVSB_SCANNER_DIR", Nothing)
-        ' the blank page opens the second document (the job does not skip blank pages, so it stays there)
-        Assert.Equal("1,2", pages)
+        ' the blank page opens the second document and, as the job skips blank pages, is not kept
+        Assert.Equal("1,1", pages)
         ' both documents are filed in Invoices with the profile
         Assert.Equal(2, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM CONTAINER WHERE FOLDERID='FD00000001' AND PROFID='PF0001'")))
         ' the station's batch is emptied and the next batch can be scanned
