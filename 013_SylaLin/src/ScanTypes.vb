@@ -71,14 +71,11 @@ End Enum
 Partial Public Class frmgdpict_scanner
     Private iScan_OCR_apnd As Integer = -1
     Private blnStatusScan As Boolean
-    Private blnScan As Boolean
     Private blnDelete As Boolean
     Private strscan_filename As String
     ''' <summary>The saved folder searches, joined with "|" (SAVE_DTFOLDERSEARCH).</summary>
     Private FolderSearch As String
     Private iScanner_LeftPanel_WD As Integer
-    ''' <summary>The names of the documents that the last import filed.</summary>
-    Private arrScanFilesImported As New ArrayList
     Private frmDelYesNo As frmYesNo
     ''' <summary>The last ten folder searches and file names typed (column DOCNAME), for the drop-downs.</summary>
     Private dtfoldersrch As DataTable = NameList("FOLDERSEARCH")
@@ -165,10 +162,10 @@ Partial Public Class frmgdpict_scanner
         blnupdatingTracker = False
     End Sub
 
-    ''' <summary>0 enables the page-editing commands and the filing panels, any other value disables them (as enable_disable_Ribbon).</summary>
+    ''' <summary>0 enables the page-editing commands, any other value disables them (as enable_disable_Ribbon); the filing
+    ''' panel stays usable (after an import the callers set its scan button and file name again).</summary>
     Private Sub Enable_DisableAll(ByVal i As Short)
         enable_disable_Ribbon(i)
-        PanelLeft.Enabled = (i = 0)
     End Sub
 End Class
 
@@ -283,8 +280,17 @@ Partial Public Class frmgdpict_scanner
         Dim ds As New DataSet
         objdb.cmdDataset("SELECT * FROM SCAN_SETTING ORDER BY SCANSETTINGNAME", ds, "DTSCANSETTING")
         ds.Tables("DTSCANSETTING").PrimaryKey = New DataColumn() {ds.Tables("DTSCANSETTING").Columns("SCAN_SETTING_ID")}
-        For Each t As String In {"DTSCAN_BARCODE", "DTSCAN_BARCODEMAP"}
-            If dsScan_Setting.Tables.Contains(t) Then ds.Merge(dsScan_Setting.Tables(t)) Else ds.Tables.Add(t)
+        ' the job's barcodes and the barcode values mapped to profile properties, as the scan-job dialog fills them
+        For Each t As String() In {New String() {"DTSCAN_BARCODE", "SCAN_SETTING_ID", "BARCODEID", "BARCODENAME", "DATATYPE", "RULE"},
+                                   New String() {"DTSCAN_BARCODEMAP", "SCANSETTINGID", "PROFILEID", "PROPERTYID", "BARCODE_VALUES", "PASSON", "MAPPEDID"}}
+            If dsScan_Setting.Tables.Contains(t(0)) Then
+                ds.Merge(dsScan_Setting.Tables(t(0)))
+            Else
+                Dim dt As DataTable = ds.Tables.Add(t(0))
+                For Each c As String In t.Skip(1)
+                    dt.Columns.Add(c)
+                Next
+            End If
         Next
         dsScan_Setting = ds
     End Sub
@@ -298,6 +304,7 @@ Partial Public Class frmgdpict_scanner
         strscanmode = dr("SCANMODE").ToString
         strdpi = dr("QUALITY").ToString
         strfileformat = dr("FILEFORMAT").ToString
+        cmbFileFormat.EditValue = strfileformat
         strpapersize = dr("PAPERSIZE").ToString
         strfilling_profile = dr("FILLING_PROFILE").ToString
         strfilling_manual = dr("FILLING_MANUAL").ToString
@@ -311,6 +318,9 @@ Partial Public Class frmgdpict_scanner
         edgefillup_setting = dr("EDGEFILLUP_SETTING").ToString
         blnpost_autodeskew = CBool(Val(dr("POST_AUTODESKEW").ToString))
         dblBlnkPg = Val(dr("SKIPBLANKPAGETHRESH").ToString)
+        ' -1: the job keeps blank pages; else they are skipped at this threshold (the scan reads the window's fields)
+        chkSkpBlnkPg.Checked = dblBlnkPg <> -1
+        If dblBlnkPg <> -1 Then spnBlnkPg.Value = CDec(dblBlnkPg)
         blnsetflnm = False
         setFilename_afterscan(dr, mode)
     End Sub
@@ -333,9 +343,10 @@ Partial Public Class frmgdpict_scanner
             setFolders()
             If Not dsscan.Tables.Contains("MASTER") Then
                 Dim m As DataTable = dsscan.Tables.Add("MASTER")
-                m.Columns.Add("DOCID", GetType(Integer)) : m.Columns.Add("DOCNAME") : m.Columns.Add("ORDERID", GetType(Double))
+                m.Columns.Add("DOCID") : m.Columns.Add("DOCNAME") : m.Columns.Add("ORDERID", GetType(Double))
                 Dim c As DataTable = dsscan.Tables.Add("CHILD")
-                c.Columns.Add("PAGEID", GetType(Integer)) : c.Columns.Add("DOCID", GetType(Integer)) : c.Columns.Add("ORDERID", GetType(Double)) : c.Columns.Add("FILENAME")
+                c.Columns.Add("PAGEID", GetType(Integer)) : c.Columns.Add("DOCID") : c.Columns.Add("ORDERID", GetType(Double)) : c.Columns.Add("FILENAME")
+                m.PrimaryKey = {m.Columns("DOCID")} : c.PrimaryKey = {c.Columns("PAGEID")}
             End If
             sylaLin.MasterTableName = "MASTER" : sylaLin.ChildTableName = "CHILD"
             sylaLin.MasterTablePKName = "DOCID" : sylaLin.ChildTablePKName = "PAGEID"
@@ -345,6 +356,7 @@ Partial Public Class frmgdpict_scanner
             PropProfSim.ObjDB = objdb
             PropProfSim.createDSFl_prof()
             If dtADR.Columns.Count = 0 Then createTableADR()
+            AddComboItems()
             FillScanJobs()
             If dsScan_Setting.Tables(0).Rows.Count > 0 Then
                 Dim drr() As DataRow = dsScan_Setting.Tables(0).Select("SCAN_SETTING_ID='" & CStr(objUserDefaults.GetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.ScanSetting, Nothing) & "").Replace("'", "''") & "'")
@@ -370,5 +382,107 @@ Partial Public Class frmgdpict_scanner
         blnscanstart = True
         BatchScan()
         blnscanstart = False
+        enable_Disable_Import(0)
+    End Sub
+End Class
+
+Partial Public Class frmgdpict_scanner
+    ''' <summary>
+    ''' An image tool of the ribbon: in page view on the page shown, in the thumbnails on the selected pages. Each page is
+    ''' changed by the GdPicture call, saved as the page's next file (ShowPageAfterChanges) and its thumbnail redrawn.
+    ''' </summary>
+    Private Sub EditPages(ByVal tool As Func(Of Integer, GdPicture10.GdPictureStatus))
+        Try
+            WaitCursor()
+            Dim ids As New ArrayList
+            If tbtnPageView.Checked Then
+                If Main_image_id = 0 Then Exit Sub
+                tool(Main_image_id)
+                GdViewer1.DisplayFromGdPictureImage(Main_image_id)
+                ShowPageAfterChanges()
+                ids.Add(iCurrtentPageID)
+            Else
+                For Each p As DVImageViewer.DVViewer.PageDetails In sylaLin.GetSelectedPageInfo
+                    strCurrentfilename = p.FileName
+                    iCurrtentPageID = p.PageId
+                    Main_image_id = oGdPictureImaging.CreateGdPictureImageFromFile(p.FileName)
+                    If Main_image_id = 0 Then Continue For
+                    tool(Main_image_id)
+                    ShowPageAfterChanges()
+                    oGdPictureImaging.ReleaseGdPictureImage(Main_image_id)
+                    Main_image_id = 0
+                    ids.Add(p.PageId)
+                Next
+            End If
+            If ids.Count > 0 Then
+                sylaLin.UpdateImage(ids)
+                SetBlns()
+            End If
+        Catch ex As Exception
+            GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
+        Finally
+            DefaultCursorSB()
+        End Try
+    End Sub
+
+    Private Sub tbtnNegate_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnNegate.ItemClick
+        EditPages(AddressOf oGdPictureImaging.FxNegative)
+    End Sub
+
+    Private Sub tbtnGrayS_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnGrayS.ItemClick
+        EditPages(AddressOf oGdPictureImaging.ConvertTo8BppGrayScale)
+    End Sub
+
+    Private Sub tbtnBnW_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnBnW.ItemClick
+        EditPages(AddressOf oGdPictureImaging.ConvertTo1Bpp)
+    End Sub
+
+    Private Sub tbtnDeskew_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnDeskew.ItemClick, tbtnDeskewPg.ItemClick
+        EditPages(AddressOf oGdPictureImaging.AutoDeskew)
+    End Sub
+
+    ''' <summary>The page view's zoom: actual size, fit to the width, the height or the whole page.</summary>
+    Private Sub tbtnZoomModes_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnActualSize.ItemClick, tbtnFitWidth.ItemClick, tbtnFitHeight.ItemClick, tbtnfitpage.ItemClick
+        If e.Item Is tbtnActualSize Then
+            GdViewer1.ZoomMode = GdPicture10.ViewerZoomMode.ZoomMode100
+        ElseIf e.Item Is tbtnFitWidth Then
+            GdViewer1.ZoomMode = GdPicture10.ViewerZoomMode.ZoomModeWidthViewer
+        ElseIf e.Item Is tbtnFitHeight Then
+            GdViewer1.ZoomMode = GdPicture10.ViewerZoomMode.ZoomModeHeightViewer
+        Else
+            GdViewer1.ZoomMode = GdPicture10.ViewerZoomMode.ZoomModeFitToViewer
+        End If
+    End Sub
+
+    ''' <summary>The page view's mouse: zoom, pan or select an area.</summary>
+    Private Sub tbtnMouseModes_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnZoom.ItemClick, tbtnpan.ItemClick, tbtnAreaSelection.ItemClick
+        If e.Item Is tbtnZoom Then
+            GdViewer1.MouseMode = GdPicture10.ViewerMouseMode.ViewerMouseModeZoom
+        ElseIf e.Item Is tbtnpan Then
+            GdViewer1.MouseMode = GdPicture10.ViewerMouseMode.MouseModePan
+        Else
+            GdViewer1.MouseMode = GdPicture10.ViewerMouseMode.MouseModeAreaSelection
+        End If
+    End Sub
+
+    Private Sub tbtnNextDoc_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnNextDoc.ItemClick
+        NextDoc(True)
+    End Sub
+
+    Private Sub tbtnPrevDoc_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnPrevDoc.ItemClick
+        PrevDoc(True)
+    End Sub
+End Class
+
+Partial Public Class frmgdpict_scanner
+    ''' <summary>The OCR menu: the language of the button pressed (its caption) is checked for its recognition data and taken.</summary>
+    Private Sub popbtnOCR_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles popbtnOCRArabic.ItemClick, popbtnOCRBulgarian.ItemClick, popbtnOCRCatalan.ItemClick, popbtnOCRChinese_Sim.ItemClick, popbtnOCRChinese_Tra.ItemClick, popbtnOCRCroatian.ItemClick, popbtnOCRCzech.ItemClick, popbtnOCRDanish_Frak.ItemClick, popbtnOCRDanish_Stan.ItemClick, popbtnOCRDutch.ItemClick, popbtnOCREnglish.ItemClick, popbtnOCRFinnish.ItemClick, popbtnOCRFranktur.ItemClick, popbtnOCRFrench.ItemClick, popbtnOCRGerman.ItemClick, popbtnOCRGreek.ItemClick, popbtnOCRHebrew.ItemClick, popbtnOCRHindi.ItemClick, popbtnOCRHungarian.ItemClick, popbtnOCRIndonesian.ItemClick, popbtnOCRItalian.ItemClick, popbtnOCRJapanese.ItemClick, popbtnOCRKorean.ItemClick, popbtnOCRLatvian.ItemClick, popbtnOCRLithuanian.ItemClick, popbtnOCRNorwegian.ItemClick, popbtnOCRPolish.ItemClick, popbtnOCRPortuguese.ItemClick, popbtnOCRRomaian.ItemClick, popbtnOCRRussian.ItemClick, popbtnOCRSerbian.ItemClick, popbtnOCRSlovak_Frak.ItemClick, popbtnOCRSlovak_Stan.ItemClick, popbtnOCRSlovenian.ItemClick, popbtnOCRSpanish.ItemClick, popbtnOCRSwedish.ItemClick, popbtnOCRTagalog.ItemClick, popbtnOCRThai.ItemClick, popbtnOCRUkrainian.ItemClick, popbtnOCRVietnamese.ItemClick, tbtnTurkish.ItemClick
+        Try
+            If Not IO.Directory.Exists(Application.StartupPath & "\OCR") Then IO.Directory.CreateDirectory(Application.StartupPath & "\OCR")
+            Check_OCR_langauage(e.Item.Caption)
+        Catch ex As Exception
+            CType(e.Item, DevExpress.XtraBars.BarButtonItem).Down = False
+            GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
+        End Try
     End Sub
 End Class
