@@ -225,10 +225,39 @@ namespace DevExpress.Web.ASPxTreeList
                 if (text == null) foreach (var v in n.values.Values) { text = v; break; }
                 w.WriteEncodedText(Convert.ToString(text ?? n.Key));
                 w.RenderEndTag();
+                for (int i = 1; i < Columns.Count; i++) if (Columns[i].Visible) { w.AddAttribute("data-field", Columns[i].FieldName); w.RenderBeginTag(HtmlTextWriterTag.Span); w.WriteEncodedText(" " + Convert.ToString(n[Columns[i].FieldName])); w.RenderEndTag(); }
                 if (n.ChildNodes.Count > 0 && n.Expanded) RenderNodes(w, n.ChildNodes);
                 w.RenderEndTag();
             }
             w.RenderEndTag();
+        }
+
+
+        // Bound mode: DataBind makes the nodes from DataSource's rows (a DataTable), each under the row whose
+        // KeyFieldName value is its ParentFieldName value (rows without such a parent are roots), with the row's
+        // fields as the node's values (no column is sorted: CustomNodeSort is not raised).
+        public event EventHandler<TreeListCustomNodeSortEventArgs> CustomNodeSort;
+        public override void DataBind()
+        {
+            base.DataBind();
+            var table = DataSource as System.Data.DataTable;
+            if (table == null || VirtualModeCreateChildren != null) return;
+            roots.Clear(); all.Clear(); focused = null; built = true;
+            foreach (System.Data.DataRow r in table.Rows)
+            {
+                if (r.RowState == System.Data.DataRowState.Deleted) continue;
+                var node = new TreeListNode(Convert.ToString(r[KeyFieldName])) { DataItem = r, Owner = this };
+                foreach (System.Data.DataColumn c in table.Columns) node[c.ColumnName] = r[c] == DBNull.Value ? null : r[c];
+                all[node.Key] = node;
+            }
+            foreach (var node in all.Values)
+            {
+                TreeListNode parent;
+                string parentKey = Convert.ToString(node[ParentFieldName]);
+                if (parentKey != node.Key && all.TryGetValue(parentKey, out parent)) { node.ParentNode = parent; parent.ChildNodes.Add(node); parent.HasChildren = true; }
+                else roots.Add(node);
+            }
+            if (roots.Count > 0) focused = roots[0];
         }
     }
 }
