@@ -3565,3 +3565,26 @@ BEGIN
     DROP TABLE #FC
 END
 GO
+-- 023 EvlaVia's two-factor code by e-mail (Classes/TwoFA, TwoFAVerify): the code (@VCODE) goes to the user's e-mail
+-- address through the immediate queue the e-mail alert service (002) sends, from the configured sender.
+CREATE PROCEDURE SENDCODEBYEMAIL @VCODE NVARCHAR(20), @USERID CHAR(6)
+AS
+BEGIN
+    SET NOCOUNT ON;
+    INSERT INTO EMAILQUEUEIMMEDIATE (EMAILFROM, EMAILTO, EMAILSUBJECT, EMAILBODY, SENDSTATUS)
+    SELECT (SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME = 'SENDEREMAIL'), EMAIL, N'Verification code',
+        N'Your verification code is ' + @VCODE + N'.', 'PENDING'
+    FROM USERMASTER WHERE USERID = @USERID AND ISNULL(EMAIL, '') <> ''
+END
+GO
+-- 023 EvlaVia's e-mailed code of a shared link (2FAValidation, @FROM 'SL') or a request link (requestlink): the code
+-- (@VCODE) goes to @EMAIL through the immediate queue the e-mail alert service (002) sends.
+CREATE PROCEDURE SEND_2FACODEBYEMAIL @VCODE NVARCHAR(20), @EMAIL NVARCHAR(MAX), @FROM VARCHAR(10)
+AS
+BEGIN
+    SET NOCOUNT ON;
+    INSERT INTO EMAILQUEUEIMMEDIATE (EMAILFROM, EMAILTO, EMAILSUBJECT, EMAILBODY, SENDSTATUS)
+    VALUES ((SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME = 'SENDEREMAIL'), @EMAIL, N'Verification code',
+        N'Your verification code is ' + @VCODE + N'.', 'PENDING')
+END
+GO
