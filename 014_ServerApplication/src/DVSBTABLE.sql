@@ -1809,3 +1809,18 @@ GO
 -- A kept version's note (023's version notes and its REST API's text search read and write it).
 ALTER TABLE FILEVERSION ADD VERSIONNOTE NVARCHAR(MAX) NULL
 GO
+-- ==== 023 EvlaVia: the recycle bin (who deleted a file or folder and when: DELETEFILEFOLDER, DELETESINGLEFILE) ====
+ALTER TABLE CONTAINER ADD DELETEDDATE DATETIME NULL
+GO
+ALTER TABLE CONTAINER ADD DELETEBY CHAR(6) NULL
+GO
+ALTER TABLE FOLDERSTRUCTURE ADD DELETEDDATE DATETIME NULL
+GO
+ALTER TABLE FOLDERSTRUCTURE ADD DELETEBY CHAR(6) NULL
+GO
+-- The icon of a cabinet made from a restricting folder template (NewCabinet, Main's new cabinet menu).
+ALTER TABLE CABINETRESTRICTION ADD ICONID INT NULL
+GO
+-- A saved search's index condition's number (the web client's search pages read it back with the conditions).
+ALTER TABLE SAVESEARCHPROFILE ADD SSPROFID INT NULL
+GO

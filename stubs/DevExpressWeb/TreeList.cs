@@ -232,32 +232,33 @@ namespace DevExpress.Web.ASPxTreeList
             w.RenderEndTag();
         }
 
-
-        // Bound mode: DataBind makes the nodes from DataSource's rows (a DataTable), each under the row whose
-        // KeyFieldName value is its ParentFieldName value (rows without such a parent are roots), with the row's
-        // fields as the node's values (no column is sorted: CustomNodeSort is not raised).
+        // FilesCountByFolder handles it; no column is sorted here, so it is not raised.
         public event EventHandler<TreeListCustomNodeSortEventArgs> CustomNodeSort;
+        /// <summary>Bound mode (Main's folder-search and saved-search trees): the DataSource table's rows as expanded
+        /// nodes keyed by KeyFieldName (the first column where the table has none), each under the node its
+        /// ParentFieldName value names, else a root.</summary>
         public override void DataBind()
         {
             base.DataBind();
-            var table = DataSource as System.Data.DataTable;
-            if (table == null || VirtualModeCreateChildren != null) return;
-            roots.Clear(); all.Clear(); focused = null; built = true;
+            var table = DataSource as System.Data.DataTable ?? (DataSource as System.Data.DataView)?.Table;
+            if (table == null || table.Columns.Count == 0 || VirtualModeCreateChildren != null) return;
+            roots.Clear(); all.Clear(); built = true; focused = null;
+            string key = table.Columns.Contains(KeyFieldName ?? "") ? KeyFieldName : table.Columns[0].ColumnName;
+            bool parents = table.Columns.Contains(ParentFieldName ?? "");
+            var nodes = new List<TreeListNode>();
             foreach (System.Data.DataRow r in table.Rows)
             {
-                if (r.RowState == System.Data.DataRowState.Deleted) continue;
-                var node = new TreeListNode(Convert.ToString(r[KeyFieldName])) { DataItem = r, Owner = this };
-                foreach (System.Data.DataColumn c in table.Columns) node[c.ColumnName] = r[c] == DBNull.Value ? null : r[c];
-                all[node.Key] = node;
+                var n = new TreeListNode(Convert.ToString(r[key])) { DataItem = r, Owner = this, Expanded = true };
+                foreach (System.Data.DataColumn c in table.Columns) n[c.ColumnName] = r[c] is DBNull ? null : r[c];
+                all[n.Key] = n;
+                nodes.Add(n);
             }
-            foreach (var node in all.Values)
+            foreach (var n in nodes)
             {
-                TreeListNode parent;
-                string parentKey = Convert.ToString(node[ParentFieldName]);
-                if (parentKey != node.Key && all.TryGetValue(parentKey, out parent)) { node.ParentNode = parent; parent.ChildNodes.Add(node); parent.HasChildren = true; }
-                else roots.Add(node);
+                TreeListNode p;
+                if (parents && all.TryGetValue(Convert.ToString(n[ParentFieldName]), out p) && p != n) { n.ParentNode = p; p.ChildNodes.Add(n); p.HasChildren = true; }
+                else roots.Add(n);
             }
-            if (roots.Count > 0) focused = roots[0];
         }
     }
 }
