@@ -4166,6 +4166,8 @@ BEGIN
         UPDATE FOLDERSTRUCTURE SET FOLDERDELETEFLAG = 'N', SELFDELETEFLAG = NULL, DELETEDDATE = NULL, DELETEBY = NULL WHERE FOLDERID = @CUR
         SELECT @CUR = FOLDERHEADER FROM FOLDERSTRUCTURE WHERE FOLDERID = @CUR
     END
+END
+GO
 -- 023 EvlaVia's FindDuplicates: the files under the folder @ID ('DV': the whole vault) that share their name (@DUPBY 0,
 -- any case) or their size (1) with another of them, with their location (the name path); then their security rows.
 CREATE PROCEDURE FIND_DUPLICATES @ID VARCHAR(10), @DUPBY INT, @UID CHAR(6)

@@ -1,0 +1,120 @@
+using System.Collections.Generic;
+using System.Net;
+using System.Net.Http;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>The administration tools over HTTP: find duplicates, files count by folder, the e-mail configuration
+    /// and the two-factor step of the login.</summary>
+    [Collection("site")]
+    public class PagesAdminToolsTests
+    {
+        readonly SiteFixture site;
+        readonly HttpClient http;
+        public PagesAdminToolsTests(SiteFixture site)
+        {
+            this.site = site;
+            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer(), AllowAutoRedirect = false }) { Timeout = System.TimeSpan.FromMinutes(5) };
+            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
+        }
+
+        object Sql(string sql)
+        {
+            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
+            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
+            {
+                c.Open();
+                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
+            }
+        }
+
+        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
+
+        HttpResponseMessage Post(string page, string html, Dictionary<string, string> values)
+        {
+            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
+            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
+            return http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result;
+        }
+        string PostText(string page, string html, Dictionary<string, string> values) { return Post(page, html, values).Content.ReadAsStringAsync().Result; }
+
+        HttpResponseMessage Login()
+        {
+            string page = http.GetStringAsync(site.Url + "Default.aspx").Result;
+            return Post("Default.aspx", page, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
+        }
+
+        [Fact]
+        public void AnAdministratorFindsTheFilesThatShareANameOrASizeUnderAFolder()
+        {
+            Sql("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('FD00000701', 'Archive', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N')");
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, DOCUMENT, FILEDELETEFLAG) VALUES " +
+                "('FL00000701', 'OFFER.TXT', 'FD00000701', GETDATE(), GETDATE(), 'UR0001', 70001, 1, 0x68, 'N'), ('FL00000702', 'lease-a.pdf', 'FD00000701', GETDATE(), GETDATE(), 'UR0001', 70002, 1, 0x68, 'N'), " +
+                "('FL00000703', 'lease-b.pdf', 'FD00000701', GETDATE(), GETDATE(), 'UR0001', 70002, 1, 0x68, 'N'), ('FL00000704', 'offer.txt', 'FD00000701', GETDATE(), GETDATE(), 'UR0001', 70003, 1, 0x68, 'Y')");
+            Login();
+            string form = http.GetStringAsync(site.Url + "FindDuplicates.aspx").Result;
+            var byName = new Dictionary<string, string> { { "__EVENTTARGET", "upFindDuplicate" }, { "__EVENTARGUMENT", "FIND" }, { "rbtnDuplicateBy", "0" } };
+            string names = WebUtility.HtmlDecode(PostText("FindDuplicates.aspx", form, byName));
+            Assert.Matches("<td[^>]*>offer.txt</td>", names);                 // Contracts\offer.txt and Contracts\Archive\OFFER.TXT
+            Assert.Matches("<td[^>]*>OFFER.TXT</td><td[^>]*>70001</td>(<td[^>]*>[^<]*</td>)?<td[^>]*>Contracts\\\\Archive</td>", names);
+            Assert.DoesNotContain("lease-a.pdf", names);
+            Assert.DoesNotContain("70003", names);                            // a deleted file is no duplicate
+            // by size: the two leases; a folder chosen first narrows the search to it
+            string chosen = PostText("FindDuplicates.aspx", form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SearchFromFolder##FD00000701##Archive" } });
+            string sizes = PostText("FindDuplicates.aspx", chosen, new Dictionary<string, string> { { "__EVENTTARGET", "upFindDuplicate" }, { "__EVENTARGUMENT", "FIND" }, { "rbtnDuplicateBy", "1" } });
+            Assert.Contains("lease-a.pdf", sizes);
+            Assert.Contains("lease-b.pdf", sizes);
+            Assert.DoesNotContain("OFFER.TXT", sizes);
+        }
+
+        [Fact]
+        public void TheFilesCountShowsAFolderAndTheFoldersUnderItWithTheirFilesAndSize()
+        {
+            Sql("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES " +
+                "('FD00000711', 'Invoices', '0', GETDATE(), GETDATE(), 'UR0001', 1, 1, 'N'), ('FD00000712', 'Paid', 'FD00000711', GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N')");
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, DOCUMENT, FILEDELETEFLAG) VALUES " +
+                "('FL00000711', 'a.pdf', 'FD00000711', GETDATE(), GETDATE(), 'UR0001', 2048, 1, 0x68, 'N'), ('FL00000712', 'b.pdf', 'FD00000712', GETDATE(), GETDATE(), 'UR0001', 100, 1, 0x68, 'N'), " +
+                "('FL00000713', 'c.pdf', 'FD00000712', GETDATE(), GETDATE(), 'UR0001', 200, 1, 0x68, 'N'), ('FL00000714', 'd.pdf', 'FD00000712', GETDATE(), GETDATE(), 'UR0001', 900, 1, 0x68, 'Y')");
+            Login();
+            string tree = WebUtility.HtmlDecode(http.GetStringAsync(site.Url + "FilesCountByFolder.aspx?ID=FD00000711").Result);
+            Assert.Matches(">Invoices</a><span data-field=\"COUNT\"> 1</span><span data-field=\"DISPLAYSIZE\"> 2 KB </span><ul>\\s*<li data-key=\"FD00000712\"", tree);
+            Assert.Contains(">Paid</a><span data-field=\"COUNT\"> 2</span><span data-field=\"DISPLAYSIZE\"> 300 Bytes</span>", tree);
+        }
+
+        [Fact]
+        public void TheMailServerIsSavedAndTurnsTheAlertsOn()
+        {
+            Login();
+            string form = http.GetStringAsync(site.Url + "EmailConfiguaration.aspx").Result;
+            Assert.Contains("name=\"txtSMTPName\"", form);
+            string saved = PostText("EmailConfiguaration.aspx", form, new Dictionary<string, string> {
+                { "__EVENTTARGET", "UPEmialConfig" }, { "__EVENTARGUMENT", "btnSaveSMTPclick" }, { "txtSenderName", "Vault" }, { "txtSender", "vault@example.org" },
+                { "txtSMTPName", "127.0.0.1" }, { "txtPortNo", "2525" }, { "txtDisplayName", "Vault" }, { "txtSMTPUserName", "vault" }, { "txtSMTPPwd", "pw" } });
+            Assert.Contains("The e-mail settings have been saved.", saved);
+            Assert.Equal("127.0.0.1", Sql("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME = 'SMTPHOST'"));
+            Assert.Equal("2525", Sql("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME = 'SMTPPORTNO'"));
+            Assert.Equal("vault@example.org", Sql("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME = 'SENDEREMAIL'"));
+            // the first mail server saved turns the alerts on, and the page shows what is stored
+            Assert.Equal("True", Sql("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME = 'ENABLEEMAILALERT'"));
+            Assert.Contains("value=\"2525\" name=\"txtPortNo\"", http.GetStringAsync(site.Url + "EmailConfiguaration.aspx").Result);
+        }
+
+        [Fact]
+        public void WithTwoFactorSignInTheLoginAsksForTheCodeAndEndsWithoutAnEncryptedLoginId()
+        {
+            Sql("UPDATE SERVERSETTINGS SET TAGVAL = 'TRUE' WHERE TAGNAME = '2FA_ENABLE'");
+            try
+            {
+                HttpResponseMessage login = Login();
+                Assert.Equal("TwoFAVerify.aspx", login.Headers.Location.OriginalString);
+                // the login id is handed on encrypted through the placeholder key, which encrypts nothing: the page
+                // has no login to verify and ends it (to the login page, logged out)
+                string verify = http.GetStringAsync(site.Url + "TwoFAVerify.aspx").Result;
+                Assert.Contains("Closewindow_TWOFA();", verify.Replace("function Closewindow_TWOFA()", ""));
+            }
+            finally { Sql("UPDATE SERVERSETTINGS SET TAGVAL = 'FALSE' WHERE TAGNAME = '2FA_ENABLE'"); }
+        }
+    }
+}
