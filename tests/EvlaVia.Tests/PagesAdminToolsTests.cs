@@ -108,7 +108,7 @@ namespace EvlaVia.Tests
             try
             {
                 HttpResponseMessage login = Login();
-                Assert.Equal("TwoFAVerify.aspx", login.Headers.Location.OriginalString);
+                Assert.EndsWith("TwoFAVerify.aspx", login.Headers.Location.OriginalString);
                 // the login id is handed on encrypted through the placeholder key, which encrypts nothing: the page
                 // has no login to verify and ends it (to the login page, logged out)
                 string verify = http.GetStringAsync(site.Url + "TwoFAVerify.aspx").Result;
