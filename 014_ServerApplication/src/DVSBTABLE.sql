@@ -1824,3 +1824,47 @@ GO
 -- A saved search's index condition's number (the web client's search pages read it back with the conditions).
 ALTER TABLE SAVESEARCHPROFILE ADD SSPROFID INT NULL
 GO
+-- ==== 023 EvlaVia's retention records (RTNNewRecord, ClsRetention) ====
+-- A record series: its retention period (DURATION in DURATIONTYPE units: 1 days, 2 months, 3 calendar years, 4 years;
+-- otherwise the fiscal year RTNYEARTYPE DURATION names) and the labels the record page shows; SERIESDEPENDSON 1 when a
+-- profile's index gives the base date (RTN_AUTOSERIESINFO).
+CREATE TABLE RTNRECORDSERIES (
+    SERIESID VARCHAR(10) NOT NULL PRIMARY KEY,
+    SERIESTITLE NVARCHAR(255) NOT NULL,
+    SERIESDESC NVARCHAR(MAX) NULL,
+    DURATION DECIMAL(18, 0) NOT NULL DEFAULT 0,
+    DURATIONTYPE DECIMAL(18, 0) NOT NULL DEFAULT 4,
+    YEARLABEL NVARCHAR(255) NULL,
+    BASEDATELABEL NVARCHAR(255) NULL,
+    SERIESDEPENDSON INT NOT NULL DEFAULT 0,
+    DEPENDONTYPE INT NULL,
+    PROPERTYID VARCHAR(6) NULL
+)
+GO
+-- The kinds of legal hold a record may be under.
+CREATE TABLE RTNHOLDTYPE (
+    HOLDTYPEID INT NOT NULL PRIMARY KEY,
+    HOLDTYPENAME NVARCHAR(255) NOT NULL
+)
+GO
+-- Fiscal years: the day (month and day of STARTDATE) a year of this type starts.
+CREATE TABLE RTNYEARTYPE (
+    YEARTYPEID INT NOT NULL PRIMARY KEY,
+    YEARTYPENAME NVARCHAR(255) NULL,
+    STARTDATE DATETIME NULL
+)
+GO
+-- A file or a physical record (CONTAINER.DOCUMENTTYPE 1/2) under retention: its series, base and disposition dates,
+-- hold and volume.
+CREATE TABLE RTNRECORDS (
+    FILEID VARCHAR(10) NOT NULL PRIMARY KEY,
+    SERIESID VARCHAR(10) NULL,
+    BASEDATE DATETIME NULL,
+    DISPOSITIONDATE DATETIME NULL,
+    HOLDTYPE NVARCHAR(MAX) NULL,
+    HOLDREASON NVARCHAR(MAX) NULL,
+    VOLUME FLOAT NULL,
+    USERID CHAR(6) NULL,
+    CREATEDDATE DATETIME NULL DEFAULT GETDATE()
+)
+GO

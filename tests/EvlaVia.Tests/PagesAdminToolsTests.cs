@@ -116,5 +116,38 @@ namespace EvlaVia.Tests
             }
             finally { Sql("UPDATE SERVERSETTINGS SET TAGVAL = 'FALSE' WHERE TAGNAME = '2FA_ENABLE'"); }
         }
+
+        [Fact]
+        public void ARetentionRecordIsFiledInAFolderWithItsSeriesAndDispositionDate()
+        {
+            Sql("INSERT INTO RTNRECORDSERIES (SERIESID, SERIESTITLE, SERIESDESC, DURATION, DURATIONTYPE, YEARLABEL, BASEDATELABEL) VALUES ('RS00000701', 'Leases', 'Kept 7 years', 7, 4, '7 years', 'Signed on')");
+            Sql("INSERT INTO RTNCUSTOMFIELDS (CUSTFIELDID, CFNAME, CFDATATYPE, CFREQUIRED) VALUES ('CF00000701', 'Shelf', 'TEXT', 1)");
+            Sql("INSERT INTO RTNCUSTFIELDVALUES (CFID, CUSTFIELDID, CUSTFIELDVALUE) VALUES (701, 'CF00000701', 'A-1')");
+            Login();
+            const string page = "RTNNewRecord.aspx?CallFromRecord=1&FDID=FD00000001&PATH=Contracts";
+            string form = http.GetStringAsync(site.Url + page).Result;
+            Assert.Contains(">Physical record</span>", form);
+            string shelf = Regex.Match(form, "name=\"(GrdCustomFields\\$ctl\\d+\\$CmbCFDyncValue)\"").Groups[1].Value;
+            var values = new Dictionary<string, string> { { "__EVENTTARGET", "UPNewRecord" }, { "__EVENTARGUMENT", "CalculateDisposeDate" },
+                { "HdnFolderID", "{\"FDID\":\"FD00000001\"}" }, { "txtName", "Lease box 7" }, { "txtDesc", "Signed leases" }, { "cmbRecordSeries", "RS00000701" },
+                { "dtBaseDate", "2024-03-15" }, { "txtVolume", "2" } };
+            string dated = PostText(page, form, new Dictionary<string, string>(values));
+            string disposal = Regex.Match(dated, "value=\"([^\"]*)\" name=\"txtDispDate\"").Groups[1].Value;
+            Assert.Equal(new System.DateTime(2031, 3, 15), System.DateTime.Parse(disposal, System.Globalization.CultureInfo.GetCultureInfo("en-US")));   // seven years on
+            values["__EVENTARGUMENT"] = "ValidateCustomFields";
+            values["txtDispDate"] = disposal;
+            // the required custom field is asked for first
+            Assert.Contains("RequireFieldMsg('Shelf value required.", PostText(page, dated, new Dictionary<string, string>(values)));
+            values[shelf] = "701";
+            Assert.Contains("parent.update_folder();", PostText(page, dated, new Dictionary<string, string>(values)));
+            string id = (string)Sql("SELECT FILEID FROM CONTAINER WHERE FILENAME = 'Lease box 7' AND FOLDERID = 'FD00000001' AND DOCUMENTTYPE = '1'");
+            Assert.NotNull(id);
+            Assert.Equal("RS00000701", Sql("SELECT SERIESID FROM RTNRECORDS WHERE FILEID = '" + id + "'"));
+            Assert.Equal(new System.DateTime(2031, 3, 15), Sql("SELECT DISPOSITIONDATE FROM RTNRECORDS WHERE FILEID = '" + id + "'"));
+            // a second record of the same name (any case) in the folder is refused
+            values["txtName"] = "LEASE BOX 7";
+            Assert.Contains("A record named \\u0027LEASE BOX 7\\u0027 already exists in this folder.", PostText(page, dated, new Dictionary<string, string>(values)));
+            Assert.Equal(1, (int)Sql("SELECT COUNT(*) FROM CONTAINER WHERE UPPER(FILENAME) = 'LEASE BOX 7'"));
+        }
     }
 }
