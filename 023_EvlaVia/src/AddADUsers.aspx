@@ -5,7 +5,7 @@
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>Add directory users</title><link rel="stylesheet" href="css/site.css" />
 <script type="text/javascript">
-  function Post(arg) { __doPostBack('upADUser', arg); }
+  function Post(arg) { __doPostBack('', arg); }
   function CloseADUser() { window.close(); }
   function SelectOU() { window.open('OrgUnitListing.aspx', 'ou'); }
   function CloseOUListing(name, dn) { Post('REFILLGRIDUSERSFOROU\u2660\u2660' + name + '\u2660' + dn); }

@@ -5,7 +5,7 @@
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>E-mail configuration</title><link rel="stylesheet" href="css/site.css" />
 <script type="text/javascript">
-  function Post(arg) { __doPostBack('UPEmialConfig', arg); }
+  function Post(arg) { __doPostBack('', arg); }
 </script></head>
 <body>
 <form id="EmailConfiguration" runat="server">

@@ -15,7 +15,7 @@
   <dx:ASPxLabel ID="ASPxLabel1" runat="server" Text="Insert field" />
   <dx:ASPxComboBox ID="cmbDynamicFields" runat="server" />
   <dxhe:ASPxHtmlEditor ID="HTMLMessage" runat="server" />
-  <dx:ASPxButton ID="btnSave" runat="server" Text="Save" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('UPProperties','SAVE');}" />
+  <dx:ASPxButton ID="btnSave" runat="server" Text="Save" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('','SAVE');}" />
   <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
 </form>
 </body>

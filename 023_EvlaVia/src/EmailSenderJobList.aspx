@@ -6,7 +6,7 @@
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>E-mail jobs</title><link rel="stylesheet" href="css/site.css" />
 <script type="text/javascript">
-  function Post(arg) { __doPostBack('UPProperties', arg); }
+  function Post(arg) { __doPostBack('', arg); }
   function EditJob() { var b = document.querySelector('input[name=jobSel]:checked'); if (b) window.location.href = 'EmailSender.aspx?MODE=EDIT&ID=' + encodeURIComponent(b.value); }
 </script></head>
 <body>

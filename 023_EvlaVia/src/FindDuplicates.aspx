@@ -9,7 +9,7 @@
   function DeleteSelected() {
     var ids = [], boxes = document.querySelectorAll('input[name=dupSel]:checked');
     for (var i = 0; i < boxes.length; i++) ids.push(boxes[i].value);
-    if (ids.length > 0 && confirm('Delete the selected files?')) __doPostBack('upFindDuplicate', 'Delete##' + ids.join(','));
+    if (ids.length > 0 && confirm('Delete the selected files?')) __doPostBack('', 'Delete##' + ids.join(','));
   }
 </script></head>
 <body>
@@ -24,7 +24,7 @@
   <dx:ASPxRadioButtonList ID="rbtnDuplicateBy" runat="server" SelectedIndex="0"><Items>
     <dx:ListEditItem Text="Name" Value="0" /><dx:ListEditItem Text="Size" Value="1" />
   </Items></dx:ASPxRadioButtonList>
-  <dx:ASPxButton ID="btnFind" runat="server" Text="Find" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('upFindDuplicate','FIND');}" />
+  <dx:ASPxButton ID="btnFind" runat="server" Text="Find" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('','FIND');}" />
   <dx:ASPxGridView ID="grdDuplicateFiles" runat="server" KeyFieldName="FID" OnDataBound="grdDuplicateFiles_DataBound" OnHtmlRowCreated="grdDuplicateFiles_HtmlRowCreated" OnDataBinding="grdDuplicateFiles_DataBinding" OnCustomColumnSort="grdDuplicateFiles_CustomColumnSort">
     <Columns>
       <dx:GridViewDataTextColumn Name="ICON" FieldName="FID" Caption=" "><DataItemTemplate>

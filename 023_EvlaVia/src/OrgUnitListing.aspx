@@ -14,7 +14,7 @@
   <dx:ASPxGridView ID="gvUsers" runat="server" KeyFieldName="DISTINGUISHEDNAME" OnDataBinding="gvUsers_DataBinding" OnHtmlDataCellPrepared="gvUsers_HtmlDataCellPrepared">
     <Columns><dx:GridViewDataTextColumn FieldName="OUNAME" Caption="Unit" /><dx:GridViewDataTextColumn FieldName="PATH" Caption="Path" /></Columns>
   </dx:ASPxGridView>
-  <dx:ASPxButton ID="btnAdd" runat="server" Text="OK" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('upADUser','SAVEOU\u2660');}" />
+  <dx:ASPxButton ID="btnAdd" runat="server" Text="OK" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('','SAVEOU\u2660');}" />
 </form>
 </body>
 </html>

@@ -5,7 +5,7 @@
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>Record</title><link rel="stylesheet" href="css/site.css" />
 <script type="text/javascript">
-  function Post(arg) { __doPostBack('UPNewRecord', arg); }
+  function Post(arg) { __doPostBack('', arg); }
   function HideProcessWindow() { }
   function RequireFieldMsg(msg) { alert(msg); }
 </script></head>

@@ -7,9 +7,9 @@
 <script type="text/javascript">
   var byEmail = false;
   function Closewindow_TWOFA() { window.location.href = 'Default.aspx?logout=1'; }
-  function UseEmail() { byEmail = true; document.getElementById('divauthapp').style.display = 'none'; document.getElementById('divauthemail').style.display = 'block'; __doPostBack('UPVerify', 'SendEmail'); }
+  function UseEmail() { byEmail = true; document.getElementById('divauthapp').style.display = 'none'; document.getElementById('divauthemail').style.display = 'block'; __doPostBack('', 'SendEmail'); }
   function UseApp() { byEmail = false; document.getElementById('divauthapp').style.display = 'block'; document.getElementById('divauthemail').style.display = 'none'; }
-  function VerifyCode() { __doPostBack('UPVerify', 'VerifyCode##' + document.getElementById('txtCode').value + '##' + (byEmail || document.getElementById('divauthapp').style.display == 'none')); }
+  function VerifyCode() { __doPostBack('', 'VerifyCode##' + document.getElementById('txtCode').value + '##' + (byEmail || document.getElementById('divauthapp').style.display == 'none')); }
 </script></head>
 <body>
 <form id="form1" runat="server">

@@ -49,21 +49,21 @@ namespace EvlaVia.Tests
         [Fact]
         public void AnAdministratorFindsTheFilesThatShareANameOrASizeUnderAFolder()
         {
-            Sql("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('FD00000701', 'Archive', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N')");
+            Sql("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('FD00000241', 'Archive', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N')");
             Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, DOCUMENT, FILEDELETEFLAG) VALUES " +
-                "('FL00000701', 'OFFER.TXT', 'FD00000701', GETDATE(), GETDATE(), 'UR0001', 70001, 1, 0x68, 'N'), ('FL00000702', 'lease-a.pdf', 'FD00000701', GETDATE(), GETDATE(), 'UR0001', 70002, 1, 0x68, 'N'), " +
-                "('FL00000703', 'lease-b.pdf', 'FD00000701', GETDATE(), GETDATE(), 'UR0001', 70002, 1, 0x68, 'N'), ('FL00000704', 'offer.txt', 'FD00000701', GETDATE(), GETDATE(), 'UR0001', 70003, 1, 0x68, 'Y')");
+                "('FL00000241', 'OFFER.TXT', 'FD00000241', GETDATE(), GETDATE(), 'UR0001', 70001, 1, 0x68, 'N'), ('FL00000242', 'lease-a.pdf', 'FD00000241', GETDATE(), GETDATE(), 'UR0001', 70002, 1, 0x68, 'N'), " +
+                "('FL00000243', 'lease-b.pdf', 'FD00000241', GETDATE(), GETDATE(), 'UR0001', 70002, 1, 0x68, 'N'), ('FL00000244', 'offer.txt', 'FD00000241', GETDATE(), GETDATE(), 'UR0001', 70003, 1, 0x68, 'Y')");
             Login();
             string form = http.GetStringAsync(site.Url + "FindDuplicates.aspx").Result;
-            var byName = new Dictionary<string, string> { { "__EVENTTARGET", "upFindDuplicate" }, { "__EVENTARGUMENT", "FIND" }, { "rbtnDuplicateBy", "0" } };
+            var byName = new Dictionary<string, string> { { "__EVENTARGUMENT", "FIND" }, { "rbtnDuplicateBy", "0" } };
             string names = WebUtility.HtmlDecode(PostText("FindDuplicates.aspx", form, byName));
             Assert.Matches("<td[^>]*>offer.txt</td>", names);                 // Contracts\offer.txt and Contracts\Archive\OFFER.TXT
             Assert.Matches("<td[^>]*>OFFER.TXT</td><td[^>]*>70001</td>(<td[^>]*>[^<]*</td>)?<td[^>]*>Contracts\\\\Archive</td>", names);
             Assert.DoesNotContain("lease-a.pdf", names);
             Assert.DoesNotContain("70003", names);                            // a deleted file is no duplicate
             // by size: the two leases; a folder chosen first narrows the search to it
-            string chosen = PostText("FindDuplicates.aspx", form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SearchFromFolder##FD00000701##Archive" } });
-            string sizes = PostText("FindDuplicates.aspx", chosen, new Dictionary<string, string> { { "__EVENTTARGET", "upFindDuplicate" }, { "__EVENTARGUMENT", "FIND" }, { "rbtnDuplicateBy", "1" } });
+            string chosen = PostText("FindDuplicates.aspx", form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SearchFromFolder##FD00000241##Archive" } });
+            string sizes = PostText("FindDuplicates.aspx", chosen, new Dictionary<string, string> { { "__EVENTARGUMENT", "FIND" }, { "rbtnDuplicateBy", "1" } });
             Assert.Contains("lease-a.pdf", sizes);
             Assert.Contains("lease-b.pdf", sizes);
             Assert.DoesNotContain("OFFER.TXT", sizes);
@@ -73,13 +73,13 @@ namespace EvlaVia.Tests
         public void TheFilesCountShowsAFolderAndTheFoldersUnderItWithTheirFilesAndSize()
         {
             Sql("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES " +
-                "('FD00000711', 'Invoices', '0', GETDATE(), GETDATE(), 'UR0001', 1, 1, 'N'), ('FD00000712', 'Paid', 'FD00000711', GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N')");
+                "('FD00000243', 'Invoices', '0', GETDATE(), GETDATE(), 'UR0001', 1, 1, 'N'), ('FD00000244', 'Paid', 'FD00000243', GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N')");
             Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, DOCUMENT, FILEDELETEFLAG) VALUES " +
-                "('FL00000711', 'a.pdf', 'FD00000711', GETDATE(), GETDATE(), 'UR0001', 2048, 1, 0x68, 'N'), ('FL00000712', 'b.pdf', 'FD00000712', GETDATE(), GETDATE(), 'UR0001', 100, 1, 0x68, 'N'), " +
-                "('FL00000713', 'c.pdf', 'FD00000712', GETDATE(), GETDATE(), 'UR0001', 200, 1, 0x68, 'N'), ('FL00000714', 'd.pdf', 'FD00000712', GETDATE(), GETDATE(), 'UR0001', 900, 1, 0x68, 'Y')");
+                "('FL00000251', 'a.pdf', 'FD00000243', GETDATE(), GETDATE(), 'UR0001', 2048, 1, 0x68, 'N'), ('FL00000252', 'b.pdf', 'FD00000244', GETDATE(), GETDATE(), 'UR0001', 100, 1, 0x68, 'N'), " +
+                "('FL00000253', 'c.pdf', 'FD00000244', GETDATE(), GETDATE(), 'UR0001', 200, 1, 0x68, 'N'), ('FL00000254', 'd.pdf', 'FD00000244', GETDATE(), GETDATE(), 'UR0001', 900, 1, 0x68, 'Y')");
             Login();
-            string tree = WebUtility.HtmlDecode(http.GetStringAsync(site.Url + "FilesCountByFolder.aspx?ID=FD00000711").Result);
-            Assert.Matches(">Invoices</a><span data-field=\"COUNT\"> 1</span><span data-field=\"DISPLAYSIZE\"> 2 KB </span><ul>\\s*<li data-key=\"FD00000712\"", tree);
+            string tree = WebUtility.HtmlDecode(http.GetStringAsync(site.Url + "FilesCountByFolder.aspx?ID=FD00000243").Result);
+            Assert.Matches(">Invoices</a><span data-field=\"COUNT\"> 1</span><span data-field=\"DISPLAYSIZE\"> 2 KB </span><ul>\\s*<li data-key=\"FD00000244\"", tree);
             Assert.Contains(">Paid</a><span data-field=\"COUNT\"> 2</span><span data-field=\"DISPLAYSIZE\"> 300 Bytes</span>", tree);
         }
 
@@ -90,7 +90,7 @@ namespace EvlaVia.Tests
             string form = http.GetStringAsync(site.Url + "EmailConfiguaration.aspx").Result;
             Assert.Contains("name=\"txtSMTPName\"", form);
             string saved = PostText("EmailConfiguaration.aspx", form, new Dictionary<string, string> {
-                { "__EVENTTARGET", "UPEmialConfig" }, { "__EVENTARGUMENT", "btnSaveSMTPclick" }, { "txtSenderName", "Vault" }, { "txtSender", "vault@example.org" },
+                { "__EVENTARGUMENT", "btnSaveSMTPclick" }, { "txtSenderName", "Vault" }, { "txtSender", "vault@example.org" },
                 { "txtSMTPName", "127.0.0.1" }, { "txtPortNo", "2525" }, { "txtDisplayName", "Vault" }, { "txtSMTPUserName", "vault" }, { "txtSMTPPwd", "pw" } });
             Assert.Contains("The e-mail settings have been saved.", saved);
             Assert.Equal("127.0.0.1", Sql("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME = 'SMTPHOST'"));
@@ -128,7 +128,7 @@ namespace EvlaVia.Tests
             string form = http.GetStringAsync(site.Url + page).Result;
             Assert.Contains(">Physical record</span>", form);
             string shelf = Regex.Match(form, "name=\"(GrdCustomFields\\$ctl\\d+\\$CmbCFDyncValue)\"").Groups[1].Value;
-            var values = new Dictionary<string, string> { { "__EVENTTARGET", "UPNewRecord" }, { "__EVENTARGUMENT", "CalculateDisposeDate" },
+            var values = new Dictionary<string, string> { { "__EVENTARGUMENT", "CalculateDisposeDate" },
                 { "HdnFolderID", "{\"FDID\":\"FD00000001\"}" }, { "txtName", "Lease box 7" }, { "txtDesc", "Signed leases" }, { "cmbRecordSeries", "RS00000701" },
                 { "dtBaseDate", "2024-03-15" }, { "txtVolume", "2" } };
             string dated = PostText(page, form, new Dictionary<string, string>(values));
