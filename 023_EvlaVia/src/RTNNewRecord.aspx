@@ -23,7 +23,7 @@
   <p><dx:ASPxLabel ID="lblRecordSeries" runat="server" Text="Record series" /> <dx:ASPxComboBox ID="cmbRecordSeries" runat="server" ClientSideEvents-SelectedIndexChanged="function(){Post('CalculateDisposeDate');}" /></p>
   <p><dx:ASPxLabel ID="lblSeriesDesc" runat="server" Text="Series description" /> <dx:ASPxMemo ID="txtSeriesDesc" runat="server" ReadOnly="true" /></p>
   <p><dx:ASPxLabel ID="lblDuration" runat="server" Text="Retention period" /> <dx:ASPxLabel ID="lblDuraionValue" runat="server" /></p>
-  <p><dx:ASPxLabel ID="lblBaseDate" runat="server" Text="Base date" /> <dx:ASPxDateEdit ID="dtBaseDate" runat="server" ClientSideEvents-DateChanged="function(){Post('CalculateDisposeDate');}" /> <dx:ASPxLabel ID="lblAutoBaseDateValue" runat="server" Visible="false" /></p>
+  <p><dx:ASPxLabel ID="lblBaseDate" runat="server" Text="Base date" /> <dx:ASPxDateEdit ID="dtBaseDate" runat="server" ClientSideEvents-DateChanged="function(){Post('CalculateDisposeDate');}" onchange="Post('CalculateDisposeDate');" /> <dx:ASPxLabel ID="lblAutoBaseDateValue" runat="server" Visible="false" /></p>
   <p><dx:ASPxLabel ID="lblDispDate" runat="server" Text="Disposition date" /> <dx:ASPxTextBox ID="txtDispDate" runat="server" ReadOnly="true" /></p>
   <p><dx:ASPxLabel ID="lblCoUser" runat="server" Text="Checked out to" Visible="false" /> <dx:ASPxLabel ID="lblCOUserName" runat="server" Visible="false" /></p>
   <p><dx:ASPxLabel ID="lblVolume" runat="server" Text="Volume" /> <dx:ASPxTextBox ID="txtVolume" runat="server" /></p>
