@@ -225,12 +225,15 @@ namespace DevExpress.Web.ASPxTreeList
                 if (text == null) foreach (var v in n.values.Values) { text = v; break; }
                 w.WriteEncodedText(Convert.ToString(text ?? n.Key));
                 w.RenderEndTag();
+                for (int i = 1; i < Columns.Count; i++) if (Columns[i].Visible) { w.AddAttribute("data-field", Columns[i].FieldName); w.RenderBeginTag(HtmlTextWriterTag.Span); w.WriteEncodedText(" " + Convert.ToString(n[Columns[i].FieldName])); w.RenderEndTag(); }
                 if (n.ChildNodes.Count > 0 && n.Expanded) RenderNodes(w, n.ChildNodes);
                 w.RenderEndTag();
             }
             w.RenderEndTag();
         }
 
+        // FilesCountByFolder handles it; no column is sorted here, so it is not raised.
+        public event EventHandler<TreeListCustomNodeSortEventArgs> CustomNodeSort;
         /// <summary>Bound mode (Main's folder-search and saved-search trees): the DataSource table's rows as expanded
         /// nodes keyed by KeyFieldName (the first column where the table has none), each under the node its
         /// ParentFieldName value names, else a root.</summary>
