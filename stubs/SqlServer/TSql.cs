@@ -217,7 +217,7 @@ namespace SqlServerStandIn
                         }
                         return new SOpt { Toks = Take(End(p, "SET")) };
                     }
-                case "RETURN": p++; return new SReturn { Expr = Take(End(p, "RETURN")) };
+                case "RETURN": p++; if (Peek()?.K == K.W && StmtKw.Contains(Peek().U)) return new SReturn { Expr = new List<Tok>() }; return new SReturn { Expr = Take(End(p, "RETURN")) };   // a bare RETURN before the next statement
                 case "EXEC": case "EXECUTE": p++; return new SExec { Toks = Take(End(p, "EXEC")) };
                 case "PRINT": p++; Take(End(p, "PRINT")); return new SNoop();
                 case "RAISERROR": case "THROW": p++; return new SRaise { Toks = Take(End(p, "RAISERROR")), Throw = k.U == "THROW" };
