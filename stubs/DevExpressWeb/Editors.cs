@@ -205,7 +205,7 @@ namespace DevExpress.Web
         }
     }
 
-    public class ListEditItemCollection : Collection<ListEditItem>
+    public partial class ListEditItemCollection : Collection<ListEditItem>
     {
         public ListEditItem Add(string text) { var i = new ListEditItem(text); Add(i); return i; }
         public ListEditItem Add(string text, object value) { var i = new ListEditItem(text, value); Add(i); return i; }
@@ -214,8 +214,8 @@ namespace DevExpress.Web
         public ListEditItem FindByText(string text) { return this.FirstOrDefault(i => i.Text == text); }
         public int IndexOfValue(object value) { var i = FindByValue(value); return i == null ? -1 : IndexOf(i); }
         public int IndexOfText(string text) { var i = FindByText(text); return i == null ? -1 : IndexOf(i); }
-        protected override void InsertItem(int index, ListEditItem item) { base.InsertItem(index, item); for (int k = 0; k < Count; k++) this[k].Index = k; }
-        protected override void RemoveItem(int index) { base.RemoveItem(index); for (int k = 0; k < Count; k++) this[k].Index = k; }
+        protected override void InsertItem(int index, ListEditItem item) { Touched = true; base.InsertItem(index, item); for (int k = 0; k < Count; k++) this[k].Index = k; }
+        protected override void RemoveItem(int index) { Touched = true; base.RemoveItem(index); for (int k = 0; k < Count; k++) this[k].Index = k; }
     }
 
     public class ListBoxColumnCollection : Collection<ListBoxColumn>
@@ -227,7 +227,7 @@ namespace DevExpress.Web
     public class ListBoxColumn { public ListBoxColumn() { } public ListBoxColumn(string fieldName) { FieldName = fieldName; } public ListBoxColumn(string fieldName, string caption) : this(fieldName) { Caption = caption; } public string FieldName { get; set; } public string Caption { get; set; } public Unit Width { get; set; } public bool Visible { get; set; } = true; }
 
     /// <summary>Base of the list editors: items (given, or made from a bound DataSource by TextField/ValueField).</summary>
-    public class ASPxListEdit : ASPxTextEdit
+    public partial class ASPxListEdit : ASPxTextEdit
     {
         public ASPxListEdit() : base(HtmlTextWriterTag.Select) { }
         public ListEditItemCollection Items { get; } = new ListEditItemCollection();
@@ -267,7 +267,7 @@ namespace DevExpress.Web
         }
         public ListEditItem SelectedItem
         {
-            get { int i = SelectedIndex; return i < 0 ? null : Items[i]; }
+            get { int i = SelectedIndex; return i < 0 ? KeptItem() : Items[i]; }
             set { Value = value?.Value; }
         }
         public override object Value
@@ -290,7 +290,7 @@ namespace DevExpress.Web
         }
         protected override void RenderContents(HtmlTextWriter writer)
         {
-            foreach (var i in Items)
+            foreach (var i in ShownItems)
             {
                 writer.AddAttribute(HtmlTextWriterAttribute.Value, Convert.ToString(i.Value));
                 if (Convert.ToString(i.Value) == Convert.ToString(Value)) writer.AddAttribute(HtmlTextWriterAttribute.Selected, "selected");
@@ -313,7 +313,7 @@ namespace DevExpress.Web
         protected override void RenderContents(HtmlTextWriter writer)
         {
             if (DropDownStyle == DropDownStyle.DropDown) return;
-            if (Value != null && Convert.ToString(Value) != "" && Items.FindByValue(Value) == null)
+            if (Value != null && Convert.ToString(Value) != "" && Items.FindByValue(Value) == null && KeptItem() == null)
             {
                 writer.AddAttribute(HtmlTextWriterAttribute.Value, Convert.ToString(Value));
                 writer.AddAttribute(HtmlTextWriterAttribute.Selected, "selected");

@@ -256,6 +256,7 @@ namespace DevExpress.Web
                 foreach (DataColumn c in dv.Table.Columns) Columns.Add(new GridViewDataTextColumn(c.ColumnName));
             SortRows();
             CreateTemplates();
+            AfterBinding();
             DataBound?.Invoke(this, EventArgs.Empty);
         }
 

@@ -134,6 +134,7 @@ namespace EvlaVia.Tests
             string dated = PostText(page, form, new Dictionary<string, string>(values));
             string disposal = Regex.Match(dated, "value=\"([^\"]*)\" name=\"txtDispDate\"").Groups[1].Value;
             Assert.Equal(new System.DateTime(2031, 3, 15), System.DateTime.Parse(disposal, System.Globalization.CultureInfo.GetCultureInfo("en-US")));   // seven years on
+            Assert.Matches("<option value=\"RS00000701\" selected=\"selected\">\\s*Leases\\s*</option>", dated);   // the series chosen still shows by its title
             values["__EVENTARGUMENT"] = "ValidateCustomFields";
             values["txtDispDate"] = disposal;
             // the required custom field is asked for first
@@ -144,6 +145,7 @@ namespace EvlaVia.Tests
             Assert.NotNull(id);
             Assert.Equal("RS00000701", Sql("SELECT SERIESID FROM RTNRECORDS WHERE FILEID = '" + id + "'"));
             Assert.Equal(new System.DateTime(2031, 3, 15), Sql("SELECT DISPOSITIONDATE FROM RTNRECORDS WHERE FILEID = '" + id + "'"));
+            Assert.Equal("A-1", Sql("SELECT CUSTFIELDVALUE FROM RTNRECORDCFVALUES WHERE FILEID = '" + id + "' AND CUSTFIELDID = 'CF00000701'"));   // the value picked, by its text
             // a second record of the same name (any case) in the folder is refused
             values["txtName"] = "LEASE BOX 7";
             Assert.Contains("A record named \\u0027LEASE BOX 7\\u0027 already exists in this folder.", PostText(page, dated, new Dictionary<string, string>(values)));

@@ -91,6 +91,23 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void ADocumentSelectedInTheRecycleBinIsRestoredByTheToolbar()
+        {
+            Cabinet(731, "Binned");
+            string doc = Upload("FD00000732", "binned.txt", "binned");
+            Main("", "DeleteFileFolderList##" + doc + "##true");
+            // the row clicked in the bin (its own post-back), then the toolbar's Restore (the callback panel's parameter)
+            string bin = http.GetStringAsync(site.Url + "RecycleBin.aspx").Result;
+            var row = Regex.Match(Regex.Match(bin, "<tr[^>]*data-key=\"" + doc + "\"[^>]*>").Value, "__doPostBack\\((?:'|&#39;)([^'&]+)(?:'|&#39;),(?:'|&#39;)(SELECT\\|\\d+)");
+            Assert.True(row.Success);
+            string selected = Post("RecycleBin.aspx", bin, new Dictionary<string, string> { { "__EVENTTARGET", row.Groups[1].Value }, { "__EVENTARGUMENT", row.Groups[2].Value } });
+            Assert.Equal("Y", Scalar("SELECT FILEDELETEFLAG FROM CONTAINER WHERE FILEID = '" + doc + "'"));
+            string restored = Post("RecycleBin.aspx", selected, new Dictionary<string, string> { { "__EVENTTARGET", "callbackProfile" }, { "__EVENTARGUMENT", "Restore" } });
+            Assert.Equal("N", Scalar("SELECT FILEDELETEFLAG FROM CONTAINER WHERE FILEID = '" + doc + "'"));
+            Assert.DoesNotContain("data-key=\"" + doc + "\"", restored);
+        }
+
+        [Fact]
         public void ADocumentCopiedIntoItsOwnFolderIsKeptUnderAFreeNameAndOneCutMovesUnlessTheNameIsTaken()
         {
             Cabinet(711, "Letters");
