@@ -1,8 +1,8 @@
 <%@ Page Language="C#" AutoEventWireup="true" Inherits="EvlaVia.RecycleBin" EnableEventValidation="false" %>
 <%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
 <%-- RecycleBin (Main's "Recycle bin"): the controls its code-behind declares, in their plainest working markup. Delete,
-     restore and empty are the callback panel's parameters Delete, Restore and EmptyBin (the toolbar's items send them); a
-     row clicked is selected. --%>
+     restore and empty are the callback panel's parameters Delete, Restore and EmptyBin (the toolbar's items send them; the
+     toolbar stands outside the update panel, whose refresh would drop its client handler); a row clicked is selected. --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>Recycle bin</title><link rel="stylesheet" href="css/site.css" /></head>
@@ -10,10 +10,10 @@
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
   <dx:ASPxCallbackPanel ID="callbackProfile" runat="server" OnCallback="callbackProfile_Callback">
-    <asp:UpdatePanel ID="UPRecycleBin" runat="server" UpdateMode="Conditional"><ContentTemplate>
       <dx:ASPxMenu ID="ToolBarRecycleBin" runat="server" ClientSideEvents-ItemClick="function(s,e){ callbackProfile.PerformCallback(e.item.name); }"><Items>
         <dx:MenuItem Name="Delete" Text="Delete" /><dx:MenuItem Name="Restore" Text="Restore" /><dx:MenuItem Name="EmptyBin" Text="Empty recycle bin" />
       </Items></dx:ASPxMenu>
+    <asp:UpdatePanel ID="UPRecycleBin" runat="server" UpdateMode="Conditional"><ContentTemplate>
       <dx:ASPxGridView ID="GrdMain" runat="server" KeyFieldName="FILE_FOLDERID" OnDataBinding="GrdMain_DataBinding" OnHtmlDataCellPrepared="GrdMain_HtmlDataCellPrepared">
         <Columns>
           <dx:GridViewDataTextColumn FieldName="ICON" Caption=" " />
