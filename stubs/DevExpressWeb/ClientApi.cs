@@ -17,6 +17,36 @@ namespace DevExpress.Web
         protected override void OnPreRender(EventArgs e) { base.OnPreRender(e); ClientApi.Register(this); }
     }
 
+    /// <summary>The grid's focused row comes back with each post-back (the row the user clicked, which is then its selected
+    /// row when no other is), before the page's Load reads it. It keeps no rows between requests: in a post-back it binds
+    /// itself (raising DataBinding, where the pages hand it its data) when its rows are first asked for, or before it is shown.</summary>
+    public partial class ASPxGridView
+    {
+        bool boundNow;
+        protected override void OnPreRender(EventArgs e)
+        {
+            EnsureBound();
+            base.OnPreRender(e);
+        }
+        void EnsureBound()
+        {
+            if (boundNow || Page == null || !Page.IsPostBack) return;
+            boundNow = true;
+            DataBind();
+        }
+        protected override void OnInit(EventArgs e)
+        {
+            base.OnInit(e);
+            DataBound += delegate { boundNow = true; };
+            int i;
+            if (Page != null && Page.IsPostBack && int.TryParse(Page.Request.Form[UniqueID + "$FocusedRow"], out i) && i >= 0)
+            {
+                FocusedRowIndex = i;
+                if (Selection.Count == 0) Selection.SelectRow(i);
+            }
+        }
+    }
+
     /// <summary>Collects the page's controls at PreRender and writes their client objects and the client library into the head.</summary>
     public class ClientApi : Control
     {
@@ -50,10 +80,14 @@ namespace DevExpress.Web
 
         const string Library = @"var dxStandIn = window.dxStandIn || (function () {
   var dx = { all: [] };
+  var css = document.createElement('style'); css.textContent = '.dxgvFocusedRow td { background: #cfe0f5; }'; document.head.appendChild(css);
   function form() { return document.forms[0]; }
   function field(n) { var f = form(), i = f.elements[n]; if (!i) { i = document.createElement('input'); i.type = 'hidden'; i.name = n; i.id = n; f.appendChild(i); } return i; }
   // a client-disabled editor still posts its value, as its server side expects
-  function enableAll() { form().querySelectorAll('[disabled]').forEach(function (i) { i.disabled = false; }); }
+  function enableAll() {
+    form().querySelectorAll('[disabled]').forEach(function (i) { i.disabled = false; });
+    dx.all.forEach(function (o) { if (/Grid/.test(o.c.kind)) field(o.c.uid + '$FocusedRow').value = o.GetFocusedRowIndex(); });
+  }
   dx.post = function (target, arg) { field('__EVENTTARGET').value = target || ''; field('__EVENTARGUMENT').value = arg == null ? '' : arg; enableAll(); form().submit(); };
   if (typeof window.__doPostBack != 'function') window.__doPostBack = dx.post;
   function Ctl(c) { this.c = c; this.name = c.name || c.id; for (var k in c.props) this[k] = c.props[k]; }
@@ -87,8 +121,8 @@ namespace DevExpress.Web
     Focus: function () { var i = this.input(); if (i) i.focus(); }, SetFocus: function () { this.Focus(); },
     InCallback: function () { return false; }, AdjustControl: function () { }, SetWidth: function () { }, SetHeight: function () { }, UpdatePosition: function () { },
     rows: function () { var e = this.GetMainElement(); return e ? Array.prototype.slice.call(e.querySelectorAll('tr[data-key]')) : []; },
-    GetFocusedRowIndex: function () { var r = this.rows(); for (var i = 0; i < r.length; i++) if (/\bdxFocused\b/.test(r[i].className)) return i; return -1; },
-    SetFocusedRowIndex: function (n) { this.rows().forEach(function (r, i) { r.className = r.className.replace(/\s*dxFocused/g, '') + (i == n ? ' dxFocused' : ''); }); },
+    GetFocusedRowIndex: function () { var r = this.rows(); for (var i = 0; i < r.length; i++) if (/\bdxgvFocusedRow\b/.test(r[i].className)) return i; return -1; },
+    SetFocusedRowIndex: function (n) { this.rows().forEach(function (r, i) { r.className = r.className.replace(/\s*dxgvFocusedRow/g, '') + (i == n ? ' dxgvFocusedRow' : ''); }); },
     GetRowKey: function (n) { var r = this.rows()[n]; return r ? r.getAttribute('data-key') : null; },
     GetVisibleRowsOnPage: function () { return this.rows().length; },
     raise: function (name, e) { var h = this.c.events[name]; if (!h) return; e = e || {}; (0, eval)('(' + h + ')')(this, e); return e; }
@@ -96,11 +130,12 @@ namespace DevExpress.Web
   dx.init = function (list) { list.forEach(function (c) { var o = new Ctl(c); dx.all.push(o); if (c.name) window[c.name] = o; else if (!(c.id in window) || window[c.id] instanceof Element) window[c.id] = o; }); };
   document.addEventListener('DOMContentLoaded', function () {
     if (form()) form().addEventListener('submit', enableAll);
+    window.__doPostBack = dx.post;   // also in place of the one the page writes, so that the editors' and grids' state goes with it
     dx.all.forEach(function (o) {
       var e = o.GetMainElement(); if (!e) return;
       var ev = o.c.events;
       if (!o.c.enabled) o.SetEnabled(false);   // ClientEnabled = false
-      if (/Grid/.test(o.c.kind)) e.addEventListener('click', function (x) { var r = x.target.closest('tr[data-key]'); if (!r) return; var i = o.rows().indexOf(r); o.SetFocusedRowIndex(i); o.raise('FocusedRowChanged'); o.raise('RowClick', { visibleIndex: i }); });
+      if (/Grid/.test(o.c.kind)) e.addEventListener('click', function (x) { var r = x.target.closest('tr[data-key]'); if (!r) return; var i = o.rows().indexOf(r); o.SetFocusedRowIndex(i); o.raise('FocusedRowChanged'); o.raise('RowClick', { visibleIndex: i }); }, true);   // before the row's own post-back, which carries it
       ['ValueChanged', 'TextChanged', 'CheckedChanged', 'SelectedIndexChanged'].forEach(function (n) { if (ev[n]) e.addEventListener('change', function () { o.raise(n, { processOnServer: false }); }); });
       // a button's Click runs in the page's global scope (its inline onclick would see the form's fields under the controls' names)
       if (ev.Click && /Button/.test(o.c.kind)) e.onclick = function (x) { var a = o.raise('Click', { processOnServer: e.type == 'submit' }); if (!a.processOnServer) x.preventDefault(); };

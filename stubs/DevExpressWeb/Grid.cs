@@ -183,7 +183,7 @@ namespace DevExpress.Web
         public int ScrollToVisibleIndexOnClient { get; set; } = -1;
     }
 
-    public class ASPxGridView : ASPxGridBase, IPostBackEventHandler
+    public partial class ASPxGridView : ASPxGridBase, IPostBackEventHandler
     {
         readonly List<object> rows = new List<object>();
         readonly Dictionary<string, GridViewDataItemTemplateContainer> cells = new Dictionary<string, GridViewDataItemTemplateContainer>();
@@ -200,7 +200,7 @@ namespace DevExpress.Web
         public GridViewSelection Selection { get; }
         public int FocusedRowIndex { get; set; } = -1;
         public int PageIndex { get; set; }
-        public int VisibleRowCount { get { return rows.Count; } }
+        public int VisibleRowCount { get { if (rows.Count == 0) EnsureBound(); return rows.Count; } }
         public bool AutoGenerateColumns { get; set; } = true;
         public int EditingRowVisibleIndex { get; private set; } = -1;
         public bool IsEditing { get { return EditingRowVisibleIndex >= 0; } }
@@ -326,6 +326,7 @@ namespace DevExpress.Web
 
         public object GetRowValues(int visibleIndex, params string[] fieldNames)
         {
+            if (rows.Count == 0) EnsureBound();
             if (visibleIndex < 0 || visibleIndex >= rows.Count) return null;
             if (fieldNames.Length == 1 && !fieldNames[0].Contains(";")) return Field(rows[visibleIndex], fieldNames[0]);
             var names = fieldNames.Length == 1 ? fieldNames[0].Split(';') : fieldNames;
