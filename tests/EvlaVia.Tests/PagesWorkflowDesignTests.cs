@@ -106,7 +106,11 @@ namespace EvlaVia.Tests
             Assert.Contains("alert('Each step needs a name of its own.')", dup);   // step names are compared without case
             Assert.DoesNotContain("data-field=\"STEPNAME\">Check<", dup);
             // a step without a transition: the design check names it and nothing is saved
-            form = Post(wf, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "CREATESTEPS##Check" }, { "txtWFName", "Untidy" } });
+            form = Post(wf, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "CREATESTEPS##Check,Spare" }, { "txtWFName", "Untidy" } });
+            // the step the user clicked in the grid (its focused row comes back with the post-back) is deleted
+            form = Post(wf, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "DELETESTEP" }, { "GrdStep$FocusedRow", "1" }, { "txtWFName", "Untidy" } });
+            Assert.DoesNotContain("data-field=\"STEPNAME\">Spare<", form);
+            Assert.Contains("data-field=\"STEPNAME\">Check<", form);
             string refused = Post(wf, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SAVEWORKFLOW" }, { "txtWFName", "Untidy" } });
             Assert.Contains("ConfirmValidate('SI♠Check')", refused);
             Assert.Equal(0, Sql("SELECT COUNT(*) FROM WFMASTER WHERE WFNAME = 'Untidy'"));
