@@ -1,8 +1,8 @@
 <%@ Page Language="C#" AutoEventWireup="true" Inherits="EvlaVia.AddWFUser" %>
 <%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
 <%-- The user and group picker of the workflow pages (AddWFUser.aspx?OPENFOR=<list>&SHOWUSER=&ONLYUSERS=&ITEMLIST=),
-     opened in the page's _WinDocBrowser window: OK hands the checked users to the page as the post-back
-     "AddUser::<ids>::<names>::<names>::<list>". --%>
+     opened in the page's _WinDocBrowser window: OK hands the checked users to the page's AddUsers(ids, names, list),
+     which posts them back as its code-behind reads them ("AddUser::..."). --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>Users</title><link rel="stylesheet" href="css/site.css" />
@@ -15,7 +15,7 @@
     });
     if (ids.length == 0) { alert('Select a user.'); return; }
     parent._WinDocBrowser.Hide();
-    parent.__doPostBack('', 'AddUser::' + ids.join(',') + '::' + names.join(',') + '::' + names.join(',') + '::' + openFor);
+    parent.AddUsers(ids, names, openFor);
   }
 </script></head>
 <body>

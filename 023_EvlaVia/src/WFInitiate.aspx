@@ -8,6 +8,12 @@
 <head runat="server"><title>Start workflow</title><link rel="stylesheet" href="css/site.css" />
 <script type="text/javascript">
   // Start posts "COMMIT"; the code-behind then refreshes the explorer around the page (parent.update_cabinet)
+  function BrowseUsers(openFor) {
+    _WinDocBrowser.SetContentUrl('AddWFUser.aspx?OPENFOR=' + openFor + '&SHOWUSER=true&ONLYUSERS=true&ITEMLIST=');
+    _WinDocBrowser.Show();
+  }
+  function BrowseFor(list) { var f = { UserAttachement: 'USER', WatcherAttachement: 'WATCHER', StepParti: 'PARTICIPANTS' }[list]; if (f) BrowseUsers(f); }
+  function AddUsers(ids, names, list) { __doPostBack('', 'AddUser::' + names.join(',') + '::' + ids.join(',') + '::' + ids.map(function () { return ''; }).join(',') + '::' + list); }
   function update_cabinet() { document.forms[0].style.display = 'none'; document.body.appendChild(document.createTextNode('The workflow is started.')); }
 </script></head>
 <body>
@@ -44,7 +50,7 @@
   <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional" OnUnload="UpdatePanel1_Unload"><ContentTemplate>
     <dx:ASPxButton ID="btnOk" runat="server" Text="Start" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ __doPostBack('', 'COMMIT'); }" />
   </ContentTemplate></asp:UpdatePanel>
-  <dx:ASPxPopupControl ID="WinDocBrowser" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
+  <dx:ASPxPopupControl ID="WinDocBrowser" runat="server" ClientInstanceName="_WinDocBrowser"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
 </form>
 </body>
 </html>

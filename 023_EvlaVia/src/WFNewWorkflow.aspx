@@ -12,6 +12,7 @@
 <script type="text/javascript">
   // the page's buttons post the post-backs the code-behind handles; its step window holds WFNewStep
   function HideProcessWindow() { }
+  function AddUsers(ids, names, list) { __doPostBack('', 'AddUser::' + ids.join(',') + '::' + names.join(',') + '::' + names.join(',') + '::' + list); }
   function BrowseUsers(openFor) {
     _WinDocBrowser.SetContentUrl('AddWFUser.aspx?OPENFOR=' + openFor + '&SHOWUSER=true&ONLYUSERS=true&ITEMLIST=');
     _WinDocBrowser.Show();

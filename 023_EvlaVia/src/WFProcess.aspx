@@ -10,6 +10,12 @@
 <script type="text/javascript">
   // OK posts "COMMIT##<transition>##"; the transition is the one the shown chooser holds (list, drop-down or the one check box)
   function HideProcessWindow() { }
+  function BrowseUsers(openFor) {
+    _WinDocBrowser.SetContentUrl('AddWFUser.aspx?OPENFOR=' + openFor + '&SHOWUSER=true&ONLYUSERS=true&ITEMLIST=');
+    _WinDocBrowser.Show();
+  }
+  function BrowseFor(list) { if (list == 'NextStepParti') BrowseUsers('PARTICIPANTS'); }
+  function AddUsers(ids, names, list) { __doPostBack('', 'AddUser::' + ids.join(',') + '::' + names.join(',') + '::' + ids.map(function () { return ''; }).join(',') + '::' + list); }
   function update_cabinet() { document.forms[0].style.display = 'none'; document.body.appendChild(document.createTextNode('The step is done.')); }
   function SelectedTransition() {
     if (rdTransition.GetVisible()) return rdTransition.GetValue();
@@ -67,6 +73,7 @@
   <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" />
   <dx:ASPxButton ID="btnOk" runat="server" Text="OK" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ __doPostBack('', 'COMMIT##' + (SelectedTransition() || '') + '##'); }" />
   <dx:ASPxHiddenField ID="hdnWFProcess" runat="server" />
+  <dx:ASPxPopupControl ID="WinDocBrowser" runat="server" ClientInstanceName="_WinDocBrowser" HeaderText="Users" />
   <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
   <dx:ASPxCallbackPanel ID="cbPnlMenu" runat="server" OnCallback="cbPnlMenu_Callback"><dx:ASPxPopupMenu ID="MnuGrid" runat="server" /></dx:ASPxCallbackPanel>
   <dx:ASPxPopupControl ID="ProcessTooltip" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl1" runat="server"><dx:ASPxLabel ID="lblProcessTooltip" runat="server" /></dx:PopupControlContentControl></dx:ASPxPopupControl>
