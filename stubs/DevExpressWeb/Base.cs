@@ -46,6 +46,7 @@ namespace DevExpress.Web
         public string PopUp { get { return this["PopUp"]; } set { this["PopUp"] = value; } }
         public string TokensChanged { get { return this["TokensChanged"]; } set { this["TokensChanged"] = value; } }
         public IEnumerable<KeyValuePair<string, string>> All { get { return handlers; } }
+        public string CommandExecuted { get { return this["CommandExecuted"]; } set { this["CommandExecuted"] = value; } }
     }
 
     public class BackwardCompatibilitySettings

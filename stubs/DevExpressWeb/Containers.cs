@@ -104,6 +104,24 @@ namespace DevExpress.Web
         public Collection<SplitterPane> Panes { get; } = new Collection<SplitterPane>();
     }
 
-    public class RibbonTab { public string Name { get; set; } public string Text { get; set; } public bool Visible { get; set; } = true; }
-    public class ASPxRibbon : ASPxWebControl { public Collection<RibbonTab> Tabs { get; } = new Collection<RibbonTab>(); }
+    [ParseChildren(true)] public class RibbonTab { public string Name { get; set; } public string Text { get; set; } public bool Visible { get; set; } = true; public Collection<RibbonGroup> Groups { get; } = new Collection<RibbonGroup>(); }
+    public class ASPxRibbon : ASPxWebControl
+    {
+        public Collection<RibbonTab> Tabs { get; } = new Collection<RibbonTab>();
+        // the tabs' items as buttons; a click runs the page's CommandExecuted handler with the item's name
+        protected override void RenderContents(HtmlTextWriter writer)
+        {
+            string handler = ClientSideEvents["CommandExecuted"];
+            foreach (var tab in Tabs) if (tab.Visible) foreach (var group in tab.Groups) foreach (var item in group.Items) if (item.Visible)
+            {
+                writer.AddAttribute(HtmlTextWriterAttribute.Type, "button");
+                writer.AddAttribute(HtmlTextWriterAttribute.Value, item.Text ?? item.Name ?? "");
+                writer.AddAttribute("data-name", item.Name ?? "");
+                if (!item.ClientEnabled) writer.AddAttribute(HtmlTextWriterAttribute.Disabled, "disabled");
+                if (!string.IsNullOrEmpty(handler)) writer.AddAttribute(HtmlTextWriterAttribute.Onclick, "(" + handler + ")(this, {item: {name: this.getAttribute('data-name')}});");
+                writer.RenderBeginTag(HtmlTextWriterTag.Input);
+                writer.RenderEndTag();
+            }
+        }
+    }
 }

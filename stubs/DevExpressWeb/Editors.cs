@@ -69,7 +69,7 @@ namespace DevExpress.Web
             SetPostedText(postCollection[postDataKey]);
             return before != Convert.ToString(Value);
         }
-        public void RaisePostDataChangedEvent() { ValueChanged?.Invoke(this, EventArgs.Empty); }
+        public virtual void RaisePostDataChangedEvent() { ValueChanged?.Invoke(this, EventArgs.Empty); }
 
         public static void ClearEditorsInContainer(Control container)
         {
@@ -414,9 +414,10 @@ namespace DevExpress.Web
             var posted = postCollection.GetValues(InputName) ?? new string[0];
             bool now = posted.Contains(UniqueID), changed = now != Checked;
             Checked = now;
-            if (changed) CheckedChanged?.Invoke(this, EventArgs.Empty);
             return changed;
         }
+        // raised once all posted values are loaded, as the page raises its controls' change events
+        public override void RaisePostDataChangedEvent() { base.RaisePostDataChangedEvent(); CheckedChanged?.Invoke(this, EventArgs.Empty); }
     }
     public class ASPxRadioButton : ASPxCheckBox
     {

@@ -42,6 +42,30 @@ namespace DevExpress.Web.ASPxSpreadsheet
         public void New() { Content = null; }
         public void Save() { Office.DocumentManager.RaiseAutoSaving(new Office.SpreadsheetDocumentInfo { DocumentId = DocumentId, Modified = true, Content = Content }); }
         public byte[] SaveCopy(object format) { return Content; }
+        public void SaveCopy(System.IO.Stream stream, object format) { if (Content != null) stream.Write(Content, 0, Content.Length); }
+        // The opened document goes to the browser and back with each post-back (its id, format and bytes); no cell editing
+        // runs here.
+        protected override void OnLoad(EventArgs e)
+        {
+            base.OnLoad(e);
+            var form = Page == null || !Page.IsPostBack ? null : Page.Request.Form;
+            if (form == null || form[UniqueID + "$Id"] == null) return;
+            DocumentId = form[UniqueID + "$Id"];
+            string fmt = form[UniqueID + "$Fmt"];
+            if (DocumentFormat == null && !string.IsNullOrEmpty(fmt)) DocumentFormat = fmt;
+            Content = Convert.FromBase64String(form[UniqueID + "$B64"] ?? "");
+        }
+        protected override void RenderContents(System.Web.UI.HtmlTextWriter writer)
+        {
+            foreach (var f in new[] { new[] { "$Id", DocumentId }, new[] { "$Fmt", Convert.ToString(DocumentFormat) }, new[] { "$B64", Content == null ? "" : Convert.ToBase64String(Content) } })
+            {
+                writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Type, "hidden");
+                writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Name, UniqueID + f[0]);
+                writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Value, f[1] ?? "");
+                writer.RenderBeginTag(System.Web.UI.HtmlTextWriterTag.Input);
+                writer.RenderEndTag();
+            }
+        }
     }
 }
 
@@ -63,6 +87,38 @@ namespace DevExpress.Web.ASPxRichEdit
         public void New() { Content = null; }
         public void Save() { Office.DocumentManager.RaiseAutoSaving(new Office.RichEditDocumentInfo { DocumentId = DocumentId, Modified = true, Content = Content }); }
         public byte[] SaveCopy(object format) { return Content; }
+        public void SaveCopy(System.IO.Stream stream, object format) { if (Content != null) stream.Write(Content, 0, Content.Length); }
+        // The opened document goes to the browser and back with each post-back (its id, format and bytes); a document in a
+        // text format (plain text, HTML, RTF) is edited as text in a text area.
+        protected override void OnLoad(EventArgs e)
+        {
+            base.OnLoad(e);
+            var form = Page == null || !Page.IsPostBack ? null : Page.Request.Form;
+            if (form == null || form[UniqueID + "$Id"] == null) return;
+            DocumentId = form[UniqueID + "$Id"];
+            string fmt = form[UniqueID + "$Fmt"];
+            if (DocumentFormat == null && !string.IsNullOrEmpty(fmt)) DocumentFormat = fmt;
+            Content = IsText ? System.Text.Encoding.UTF8.GetBytes(form[UniqueID] ?? "") : Convert.FromBase64String(form[UniqueID + "$B64"] ?? "");
+        }
+        protected override void RenderContents(System.Web.UI.HtmlTextWriter writer)
+        {
+            foreach (var f in new[] { new[] { "$Id", DocumentId }, new[] { "$Fmt", Convert.ToString(DocumentFormat) }, new[] { "$B64", Content == null ? "" : Convert.ToBase64String(Content) } })
+            {
+                writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Type, "hidden");
+                writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Name, UniqueID + f[0]);
+                writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Value, f[1] ?? "");
+                writer.RenderBeginTag(System.Web.UI.HtmlTextWriterTag.Input);
+                writer.RenderEndTag();
+            }
+            if (!IsText) return;
+            writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Name, UniqueID);
+            writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Rows, "20");
+            writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Cols, "100");
+            writer.RenderBeginTag(System.Web.UI.HtmlTextWriterTag.Textarea);
+            writer.WriteEncodedText(Content == null ? "" : System.Text.Encoding.UTF8.GetString(Content));
+            writer.RenderEndTag();
+        }
+        bool IsText { get { string f = Convert.ToString(DocumentFormat); return f == "" || f == "PlainText" || f == "Html" || f == "Rtf"; } }
     }
 }
 

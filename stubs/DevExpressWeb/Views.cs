@@ -156,6 +156,7 @@ namespace DevExpress.Web
         public object DataItem { get; set; }
         public TreeViewNode Parent { get; internal set; }
         public TreeViewNodeCollection Nodes { get; }
+        public ItemImageProperties Image { get; } = new ItemImageProperties();
     }
     public class TreeViewNodeCollection : Collection<TreeViewNode>
     {

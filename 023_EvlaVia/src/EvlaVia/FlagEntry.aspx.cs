@@ -169,9 +169,9 @@ namespace EvlaVia
                         Flg.OwnerID = Convert.ToString(cmbDocOwnership.Value);
                         Flg.MaintainVersion = chkMaintanVersion.Checked;
                         if (rdSecurity.SelectedIndex == 0)
-                            Flg.SecurityType = SecurityType.SecuritList;
+                            Flg.SecurityType = SecurityType.CustomSecurity;
                         else if (rdSecurity.SelectedIndex == 1)
-                            Flg.SecurityType = SecurityType.SecuritySame;
+                            Flg.SecurityType = SecurityType.ClearSecurity;
                         Flg.SecurityTemplateID = hdnSecurityTemplateID.Value;
 
                         if (chkDocSecurity.Checked == true && rdSecurity.SelectedIndex == 0)
@@ -232,13 +232,13 @@ namespace EvlaVia
                         switch (Request["FLAGID"])
                         {
                             case null:
-                                if (Flg.IsDuplicate(SaveMode.Save, _flag, Convert.ToInt32(cmbFlag.Value), Flg.FlagID))
+                                if (Flg.IsDuplicate(SaveMode.Insert, _flag, Convert.ToInt32(cmbFlag.Value), Flg.FlagID))
                                 {
                                     Common.ShowMessage(Resources.Resource.strDVTitle, Resources.messages.A194);
                                     return;
                                 }
 
-                                Flg.SaveFlag(SaveMode.Save, ref _iRetVal);
+                                Flg.SaveFlag(SaveMode.Insert, ref _iRetVal);
 
                                 break;
 

@@ -97,7 +97,7 @@ namespace EvlaVia
 
         protected void BtnSave_Click(object sender, EventArgs e)
         {
-            Flag flag;
+            JalraVex.Flag flag;
 
             try
             {
@@ -125,7 +125,7 @@ namespace EvlaVia
 
                     if (this.cmbIcon.SelectedIndex != -1)
                     {
-                        flag = new Flag();
+                        flag = new JalraVex.Flag();
                         flag.Assign_Clear_Flag(FlagOperation.Assign, ViewState["FileID"].ToString(), clsAppSetting.ApplicationSetting.UserID.ToString(), this.TxtNotes.Text.Trim(), Convert.ToInt32(this.cmbIcon.Value));
                         flag.Dispose();
 
@@ -135,7 +135,7 @@ namespace EvlaVia
                 {
                     if (Session["FileID"] != null)
                     {
-                        flag = new Flag();
+                        flag = new JalraVex.Flag();
                         if (this.cmbIcon.Value != null)
                         { 
                             flag.Assign_Clear_Flag(FlagOperation.Assign, Session["FileID"].ToString(), clsAppSetting.ApplicationSetting.UserID.ToString(), this.TxtNotes.Text.Trim(), Convert.ToInt32(this.cmbIcon.Value));

@@ -1,0 +1,79 @@
+using System.Collections.Generic;
+using System.Net;
+using System.Net.Http;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>The advanced search by an index value over HTTP (issue 23): a condition set in the profile grid's edit
+    /// form (AdvancedSearch.aspx), the search listed in the explorer's grid (Main.aspx).</summary>
+    [Collection("site")]
+    public class PagesIndexSearchTests
+    {
+        readonly SiteFixture site;
+        readonly HttpClient http;
+        public PagesIndexSearchTests(SiteFixture site)
+        {
+            this.site = site;
+            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer() }) { Timeout = System.TimeSpan.FromMinutes(5) };
+            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
+            Post("Default.aspx", http.GetStringAsync(site.Url + "Default.aspx").Result, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
+        }
+
+        void Sql(string sql)
+        {
+            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
+            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
+            {
+                c.Open();
+                new System.Data.SqlClient.SqlCommand(sql, c).ExecuteNonQuery();
+            }
+        }
+
+        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
+
+        string Post(string page, string html, Dictionary<string, string> values)
+        {
+            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
+            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
+            if (!values.ContainsKey("__EVENTARGUMENT")) values["__EVENTARGUMENT"] = "";
+            return http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result;
+        }
+
+        [Fact]
+        public void SearchByAnIndexValueListsOnlyTheFileThatHoldsIt()
+        {
+            // the index "Client": ACME on offer.txt, Globex on a second file of the cabinet
+            Sql("INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE) VALUES ('PR0901', 'Client', 'TEXT')");
+            Sql("INSERT INTO FILEPROPERTIES (FILEID, PROPERTYID, PROPERTYVALUE) VALUES ('FL00000001', 'PR0901', 'ACME')");
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000901', 'invoice.txt', 'Invoice', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x68656C6C6F, 'N')");
+            Sql("INSERT INTO FILEPROPERTIES (FILEID, PROPERTYID, PROPERTYVALUE) VALUES ('FL00000901', 'PR0901', 'Globex')");
+
+            const string page = "AdvancedSearch.aspx";
+            string form = http.GetStringAsync(site.Url + page).Result;
+            var common = new Dictionary<string, string> { { "HDNFFID", WebUtility.HtmlDecode(Regex.Match(form, "id=\"HDNFFID\" name=\"HDNFFID\" value=\"([^\"]*)\"").Groups[1].Value) },
+                { "rdgAdvSearch", "0" }, { "rdgVersions", "0" }, { "cmbfilefolder", "0" }, { "rdgProfileProp", "0" }, { "chkProfileSearch", "chkProfileSearch" } };
+            System.Func<string, Dictionary<string, string>, Dictionary<string, string>> with = (html, more) =>
+            {
+                var v = new Dictionary<string, string>(common) { { "hf", WebUtility.HtmlDecode(Regex.Match(html, "id=\"hf\" name=\"hf\" value=\"([^\"]*)\"").Groups[1].Value) } };
+                foreach (var kv in more) v[kv.Key] = kv.Value;
+                return v;
+            };
+            form = Post(page, form, with(form, new Dictionary<string, string>()));
+            // "Add condition" opens the condition row's edit form: the index and its values are offered
+            form = Post(page, form, with(form, new Dictionary<string, string> { { "btnProfCond", "" } }));
+            Assert.Matches("<option value=\"PR0901\">\\s*Client\\s*</option>", form);
+            Assert.Matches("<option value=\"ACME\">\\s*ACME\\s*</option>", form);
+            form = Post(page, form, with(form, new Dictionary<string, string> { { "__EVENTTARGET", "gvprofile" }, { "__EVENTARGUMENT", "UPDATEEDIT" },
+                { "editform$ProfileEditor", "-99" }, { "editform$PropertyEditor", "PR0901" }, { "editform$CriteriaEditor", "=" }, { "editform$PropertyValueCombo", "ACME" } }));
+            Assert.Matches("<td[^>]*>Client</td>\\s*<td[^>]*>[^<]*</td>\\s*<td[^>]*>ACME</td>", form);
+            Assert.Contains("window.UpdateMain()", Post(page, form, with(form, new Dictionary<string, string> { { "btnSearch", "" } })));
+
+            string main = http.GetStringAsync(site.Url + "Main.aspx").Result;
+            string grid = Post("Main.aspx", main, new Dictionary<string, string> { { "__EVENTARGUMENT", "LoadSearch" } });
+            Assert.Matches("<td[^>]*>offer.txt</td>", grid);
+            Assert.DoesNotMatch("<td[^>]*>invoice.txt</td>", grid);
+        }
+    }
+}
