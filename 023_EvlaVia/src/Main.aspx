@@ -35,7 +35,7 @@
   <dx:ASPxPanel ID="ASPxPanel1" runat="server" />
   <asp:UpdatePanel ID="UPToolbar" runat="server" UpdateMode="Conditional" OnUnload="UPToolbar_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <asp:ImageButton ID="ImageButton1" runat="server" ImageUrl="~/images/blank.png" />
-  <dx:ASPxMenu ID="ToolbarMain" runat="server" OnItemClick="ToolbarMain_ItemClick"><Items><dx:MenuItem Name="TINew" Text="New"><Items><dx:MenuItem Name="TIEForms" Text="E-forms" /></Items></dx:MenuItem><dx:MenuItem Name="TIAdmin" Text="Admin"><Items><dx:MenuItem Name="TIEforms" Text="E-forms" /><dx:MenuItem Name="TIEmailSender" Text="Email sender" /></Items></dx:MenuItem><dx:MenuItem Name="abttitle" Text="Reports" /><dx:MenuItem Name="TIReport" Text="Report" /><dx:MenuItem Name="TIReportCount" Text="Report count" /><dx:MenuItem Name="TIReportList" Text="Report list" /><dx:MenuItem Name="TICFindDuplicate" Text="Find duplicates" /><dx:MenuItem Name="TIRecycleBin" Text="Recycle bin" /></Items></dx:ASPxMenu>
+  <dx:ASPxMenu ID="ToolbarMain" runat="server" OnItemClick="ToolbarMain_ItemClick"><Items><dx:MenuItem Name="TINew" Text="New"><Items><dx:MenuItem Name="TIEForms" Text="E-forms" /></Items></dx:MenuItem><dx:MenuItem Name="TITasks" Text="Tasks" NavigateUrl="TaskMain.aspx" /><dx:MenuItem Name="TIAdmin" Text="Admin"><Items><dx:MenuItem Name="TIEforms" Text="E-forms" /><dx:MenuItem Name="TIEmailSender" Text="Email sender" /></Items></dx:MenuItem><dx:MenuItem Name="abttitle" Text="Reports" /><dx:MenuItem Name="TIReport" Text="Report" /><dx:MenuItem Name="TIReportCount" Text="Report count" /><dx:MenuItem Name="TIReportList" Text="Report list" /><dx:MenuItem Name="TICFindDuplicate" Text="Find duplicates" /><dx:MenuItem Name="TIRecycleBin" Text="Recycle bin" /></Items></dx:ASPxMenu>
   <asp:UpdatePanel ID="UPBTNFOLDERSEARCH" runat="server" UpdateMode="Conditional" OnUnload="UPBTNFOLDERSEARCH_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxButtonEdit ID="btnFolderSearch_1" runat="server" />
   <dx:ASPxButtonEdit ID="btnFolderSearch_2" runat="server" />
@@ -100,7 +100,7 @@
   <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional" OnUnload="UpdatePanel1_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxButton ID="btnProfile" runat="server" />
   <dx:ASPxButton ID="btnNotes" runat="server" />
-  <dx:ASPxButton ID="btnTask" runat="server" />
+  <dx:ASPxButton ID="btnTask" runat="server" Text="Tasks" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ var cell = document.querySelector('#GrdMain tr.dxgvFocusedRow td[data-field=PATH]'); window.open('Task_Show_RightPnl.aspx?FID=' + encodeURIComponent(cell ? cell.textContent.split('\\').pop() : ''), 'Tasks'); }" /></dx:ASPxButton>
   <dx:ASPxButton ID="btnPreivew" runat="server" />
   <asp:UpdatePanel ID="UpFooter" runat="server" UpdateMode="Conditional" OnUnload="UpFooter_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxLabel ID="stbarLic" runat="server" />

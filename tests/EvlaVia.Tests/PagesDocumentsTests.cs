@@ -1,0 +1,52 @@
+using System.Collections.Generic;
+using System.Net;
+using System.Net.Http;
+using System.Text;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>EditDocument over HTTP (issue 23): a text document opened in the rich-text editor stand-in, changed and
+    /// saved through the ribbon's save (callbackMain1 SAVE_RTF), then downloaded with the new text.</summary>
+    [Collection("site")]
+    public class PagesDocumentsTests
+    {
+        readonly SiteFixture site;
+        readonly HttpClient http;
+        public PagesDocumentsTests(SiteFixture site)
+        {
+            this.site = site;
+            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer() }) { Timeout = System.TimeSpan.FromMinutes(5) };
+            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
+            Post("Default.aspx", http.GetStringAsync(site.Url + "Default.aspx").Result, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
+        }
+
+        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + Regex.Escape(name) + "\"[^>]*value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
+
+        string Post(string page, string html, Dictionary<string, string> values)
+        {
+            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
+            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
+            if (!values.ContainsKey("__EVENTARGUMENT")) values["__EVENTARGUMENT"] = "";
+            return http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result;
+        }
+
+        [Fact]
+        public void ATextDocumentIsEditedAndSaved()
+        {
+            var upload = new MultipartFormDataContent();
+            upload.Add(new ByteArrayContent(Encoding.UTF8.GetBytes("first line")), "file", "memo.txt");
+            string id = http.PostAsync(site.Url + "UploadFile.aspx?FolderID=FD00000001", upload).Result.Content.ReadAsStringAsync().Result.Trim();
+
+            string page = "EditDocument.aspx?MODE=E&DOCTYPE=RTF&FILEID=" + id + "&FILENAME=memo.txt";
+            string form = http.GetStringAsync(site.Url + page).Result;
+            Assert.Contains("data-name=\"SAVE\"", form);
+            string answer = Post(page, form, new Dictionary<string, string> { { "__EVENTTARGET", "callbackMain1" }, { "__EVENTARGUMENT", "SAVE_RTF" },
+                { "rtfViewer", "first line\nsecond line" }, { "rtfViewer$Id", Field(form, "rtfViewer$Id") }, { "rtfViewer$Fmt", Field(form, "rtfViewer$Fmt") },
+                { "hdnFILEID", id }, { "hdnFILENAME", "memo.txt" }, { "hdnMODE", "E" } });
+            Assert.DoesNotMatch("alert\\(", answer);
+            Assert.Equal("first line\nsecond line", http.GetStringAsync(site.Url + "DownloadFile.aspx?FLID=" + id + "&EVENT=3").Result);
+        }
+    }
+}
