@@ -17,7 +17,7 @@
     <dx:ASPxRoundPanel ID="rdDocStatus" runat="server" HeaderText="Document status">
       <dx:ASPxLabel ID="lblStatusName" runat="server" Text="Name" /> <dx:ASPxTextBox ID="txtStatusName" runat="server" />
       <dx:ASPxLabel ID="lblDesc" runat="server" Text="Description" /> <dx:ASPxTextBox ID="txtDesc" runat="server" />
-      <dx:ASPxLabel ID="lblFlag" runat="server" Text="Icon" /> <dx:ASPxComboBox ID="cmbFlag" runat="server" />
+      <dx:ASPxLabel ID="lblFlag" runat="server" Text="Icon" /> <dx:ASPxComboBox ID="cmbFlag" runat="server" ValueField="FLAGID" TextField="FLAGID" ImageUrlField="FLAGPATH" />
       <dx:ASPxLabel ID="lblMaintainVersion" runat="server" Text="Keep a version" /> <dx:ASPxCheckBox ID="chkMaintanVersion" runat="server" />
     </dx:ASPxRoundPanel>
     <dx:ASPxRoundPanel ID="rdDocChanges" runat="server" HeaderText="Changes to the document">

@@ -7,8 +7,9 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>EditDocument over HTTP (issue 23): a text document opened in the rich-text editor stand-in, changed and
-    /// saved through the ribbon's save (callbackMain1 SAVE_RTF), then downloaded with the new text.</summary>
+    /// <summary>Document pages over HTTP (issue 23): a text document opened in EditDocument's rich-text editor stand-in,
+    /// changed and saved through the ribbon's save (callbackMain1 SAVE_RTF), then downloaded with the new text; a
+    /// document status made in FlagEntry, a second of the same name refused.</summary>
     [Collection("site")]
     public class PagesDocumentsTests
     {
@@ -47,6 +48,19 @@ namespace EvlaVia.Tests
                 { "hdnFILEID", id }, { "hdnFILENAME", "memo.txt" }, { "hdnMODE", "E" } });
             Assert.DoesNotMatch("alert\\(", answer);
             Assert.Equal("first line\nsecond line", http.GetStringAsync(site.Url + "DownloadFile.aspx?FLID=" + id + "&EVENT=3").Result);
+        }
+
+        [Fact]
+        public void ADocumentStatusIsSavedAndASecondOfTheSameNameRefused()
+        {
+            var values = new Dictionary<string, string> { { "__EVENTARGUMENT", "Save" }, { "txtStatusName", "Approved" }, { "txtDesc", "Checked by legal" }, { "cmbFlag", "3" }, { "rdSecurity", "0" } };
+            string form = http.GetStringAsync(site.Url + "FlagEntry.aspx").Result;
+            Assert.Contains("<option value=\"3\"", form);
+            string answer = Post("FlagEntry.aspx", form, new Dictionary<string, string>(values));
+            Assert.Contains("_GeneralWindowNoRefresh.Hide", answer);
+            Assert.DoesNotMatch("alert\\(", answer);
+            form = http.GetStringAsync(site.Url + "FlagEntry.aspx").Result;
+            Assert.Contains("A document status of this name or icon already exists.", Post("FlagEntry.aspx", form, new Dictionary<string, string>(values)));
         }
     }
 }

@@ -658,7 +658,7 @@ namespace EvlaVia
                 if (FFID.Trim().StartsWith("FL"))
                 {
                     strIconpath = System.IO.Path.GetExtension(Filename).Replace(".", "");
-                    if (System.IO.File.Exists(HttpContext.Current.Server.MapPath(@"images\Folder\" + strIconpath + ".png")))
+                    if (System.IO.File.Exists(HttpContext.Current.Server.MapPath("images/Folder/" + strIconpath + ".png")))
                     {
                         strIconpath = string.Format(@"images\Folder\{0}.png", strIconpath);
                     }
