@@ -22,13 +22,13 @@
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
   <dx:ASPxHiddenField ID="hdnfldname" runat="server" />
   <dx:ASPxTextBox ID="txtAdvSearch" runat="server" />
-  <dx:ASPxRadioButtonList ID="rdgAdvSearch" runat="server" SelectedIndex="0"><Items>
+  <dx:ASPxRadioButtonList ID="rdgAdvSearch" runat="server" Value="0"><Items>
     <dx:ListEditItem Text="All words" Value="0" /><dx:ListEditItem Text="Any word" Value="1" /><dx:ListEditItem Text="Exact phrase" Value="2" />
   </Items></dx:ASPxRadioButtonList>
   <dx:ASPxCheckBox ID="chkFlName" runat="server" Text="Name" />
   <dx:ASPxCheckBox ID="chkVerNote" runat="server" Text="Version notes" />
   <dx:ASPxCheckBox ID="chkDesc" runat="server" Text="Description" />
-  <dx:ASPxRadioButtonList ID="rdgVersions" runat="server" SelectedIndex="0"><Items>
+  <dx:ASPxRadioButtonList ID="rdgVersions" runat="server" Value="0"><Items>
     <dx:ListEditItem Text="Latest version" Value="0" /><dx:ListEditItem Text="All versions" Value="1" />
   </Items></dx:ASPxRadioButtonList>
   <dx:ASPxCheckBox ID="chkContentSrch" runat="server" Text="Content" />
@@ -39,7 +39,7 @@
   <dx:ASPxCheckBox ID="chkcrntfolder" runat="server" Text="Current folder only" />
   <dx:ASPxCheckBox ID="chkArchive" runat="server" Text="Archived" />
   <dx:ASPxLabel ID="ASPxLabel7" runat="server" Text="Files/folders" />
-  <dx:ASPxComboBox ID="cmbfilefolder" runat="server" SelectedIndex="0"><Items>
+  <dx:ASPxComboBox ID="cmbfilefolder" runat="server" Value="0"><Items>
     <dx:ListEditItem Text="Files and folders" Value="0" /><dx:ListEditItem Text="Files" Value="1" /><dx:ListEditItem Text="Folders" Value="2" />
   </Items></dx:ASPxComboBox>
   <dx:ASPxLabel ID="ASPxLabel2" runat="server" Text="Checked out by" />
@@ -68,7 +68,7 @@
   <dx:ASPxComboBox ID="cmbFlag" runat="server" />
   <asp:UpdatePanel ID="UPProfile" runat="server" UpdateMode="Conditional"><ContentTemplate>
     <dx:ASPxCheckBox ID="chkProfileSearch" runat="server" Text="Index values" AutoPostBack="true" OnCheckedChanged="chkProfileSearch_CheckedChanged" />
-    <dx:ASPxRadioButtonList ID="rdgProfileProp" runat="server" SelectedIndex="0"><Items>
+    <dx:ASPxRadioButtonList ID="rdgProfileProp" runat="server" Value="0"><Items>
       <dx:ListEditItem Text="All conditions" Value="0" /><dx:ListEditItem Text="Any condition" Value="1" />
     </Items></dx:ASPxRadioButtonList>
     <dx:ASPxButton ID="btnProfCond" runat="server" Text="Add condition" OnClick="btnProfCond_Click" />

@@ -22,7 +22,7 @@
     </dx:ASPxRoundPanel>
     <dx:ASPxRoundPanel ID="rdDocChanges" runat="server" HeaderText="Changes to the document">
       <dx:ASPxLabel ID="ASPxLabel2" runat="server" Text="Security" /> <dx:ASPxCheckBox ID="chkDocSecurity" runat="server" />
-      <dx:ASPxRadioButtonList ID="rdSecurity" runat="server" SelectedIndex="0"><Items>
+      <dx:ASPxRadioButtonList ID="rdSecurity" runat="server" Value="0"><Items>
         <dx:ListEditItem Text="These users and groups" Value="0" /><dx:ListEditItem Text="Clear the security" Value="1" />
       </Items></dx:ASPxRadioButtonList>
       <dx:ASPxButton ID="btnConfigure" runat="server" Text="Configure" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ OpenSecurity(); }" /></dx:ASPxButton>

@@ -15,7 +15,7 @@
   <dx:ASPxLabel ID="ASPxLabel1" runat="server" Text="Name" />
   <dx:ASPxTextBox ID="txtSSName" runat="server" />
   <dx:ASPxLabel ID="ASPxLabel3" runat="server" Text="Use" />
-  <dx:ASPxRadioButtonList ID="rdgSavesearch" runat="server" SelectedIndex="0"><Items>
+  <dx:ASPxRadioButtonList ID="rdgSavesearch" runat="server" Value="0"><Items>
     <dx:ListEditItem Text="Only me" Value="0" /><dx:ListEditItem Text="Everyone" Value="1" />
   </Items></dx:ASPxRadioButtonList>
   <dx:ASPxCheckBox ID="chkShowCriteria" runat="server" Text="Show the criteria when it runs" />
