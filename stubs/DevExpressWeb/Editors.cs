@@ -22,7 +22,7 @@ namespace DevExpress.Web
     public enum CheckState { Checked, Unchecked, Indeterminate }
 
     public class RequiredFieldSettings { public bool IsRequired { get; set; } public string ErrorText { get; set; } }
-    public class ValidationSettings
+    public partial class ValidationSettings
     {
         public RequiredFieldSettings RequiredField { get; } = new RequiredFieldSettings();
         public string ValidationGroup { get; set; }
@@ -87,6 +87,15 @@ namespace DevExpress.Web
             if (AutoPostBack && Page != null) writer.AddAttribute(HtmlTextWriterAttribute.Onchange, Page.ClientScript.GetPostBackEventReference(this, ""));
             base.AddAttributesToRender(writer);
         }
+        /// <summary>Clears the editors in container; recursive: also those in its child controls (else only its own).</summary>
+        public static void ClearEditorsInContainer(Control container, bool recursive)
+        {
+            foreach (Control c in container.Controls)
+            {
+                if (c is ASPxEdit e) e.Value = null;
+                if (recursive) ClearEditorsInContainer(c, true);
+            }
+        }
     }
 
     public class ASPxTextEdit : ASPxEdit
@@ -116,7 +125,7 @@ namespace DevExpress.Web
             base.AddAttributesToRender(writer);
         }
     }
-    public class ASPxTextBox : ASPxTextBoxBase { }
+    public partial class ASPxTextBox : ASPxTextBoxBase { }
 
     public class EditButton { public string Text { get; set; } public bool Visible { get; set; } = true; }
     public class ASPxButtonEditBase : ASPxTextBoxBase { public List<EditButton> Buttons { get; } = new List<EditButton>(); }
@@ -313,12 +322,49 @@ namespace DevExpress.Web
         public event CallbackEventHandlerBase Callback;
         protected override void OnPreRender(EventArgs e) { base.OnPreRender(e); }
         internal void RaiseCallback(string parameter) { Callback?.Invoke(this, new CallbackEventArgsBase(parameter)); }
-        // The page's client handler of a new selection runs when the list's choice changes (the list as its sender).
+        /// <summary>A value that is none of the items (text typed or set) shows as the selected entry, as in the editor's box.</summary>
+        protected override void RenderContents(HtmlTextWriter writer)
+        {
+            if (DropDownStyle == DropDownStyle.DropDown) return;
+            if (Value != null && Convert.ToString(Value) != "" && Items.FindByValue(Value) == null)
+            {
+                writer.AddAttribute(HtmlTextWriterAttribute.Value, Convert.ToString(Value));
+                writer.AddAttribute(HtmlTextWriterAttribute.Selected, "selected");
+                writer.RenderBeginTag(HtmlTextWriterTag.Option);
+                writer.WriteEncodedText(Convert.ToString(Value));
+                writer.RenderEndTag();
+            }
+            base.RenderContents(writer);
+        }
+        /// <summary>An editable combo (DropDownStyle.DropDown) is a text box offering its items (a datalist); the text
+        /// typed or picked is its value.</summary>
+        protected override HtmlTextWriterTag TagKey { get { return DropDownStyle == DropDownStyle.DropDown ? HtmlTextWriterTag.Input : base.TagKey; } }
         protected override void AddAttributesToRender(HtmlTextWriter writer)
         {
+            // The page's client handler of a new selection runs when the list's choice changes (the list as its sender).
             string changed = ClientSideEvents.SelectedIndexChanged;
             if (!string.IsNullOrEmpty(changed) && !AutoPostBack) writer.AddAttribute(HtmlTextWriterAttribute.Onchange, "(" + changed + ")(this, {});");
+            if (DropDownStyle == DropDownStyle.DropDown)
+            {
+                writer.AddAttribute(HtmlTextWriterAttribute.Type, "text");
+                writer.AddAttribute(HtmlTextWriterAttribute.Value, Text);
+                writer.AddAttribute("list", ClientID + "_list");
+            }
             base.AddAttributesToRender(writer);
+        }
+        protected override void Render(HtmlTextWriter writer)
+        {
+            base.Render(writer);
+            if (DropDownStyle != DropDownStyle.DropDown) return;
+            writer.AddAttribute(HtmlTextWriterAttribute.Id, ClientID + "_list");
+            writer.RenderBeginTag("datalist");
+            foreach (var i in Items)
+            {
+                writer.AddAttribute(HtmlTextWriterAttribute.Value, i.Text ?? "");
+                writer.RenderBeginTag(HtmlTextWriterTag.Option);
+                writer.RenderEndTag();
+            }
+            writer.RenderEndTag();
         }
     }
 
@@ -526,6 +572,7 @@ namespace DevExpress.Web
             base.AddAttributesToRender(writer);
         }
         protected override void OnPreRender(EventArgs e) { base.OnPreRender(e); if (Page != null) Page.RegisterRequiresRaiseEvent(this); }
+        public BackgroundImage BackgroundImage { get; } = new BackgroundImage();
         // A button of a group (GroupName) keeps its checked state in a hidden input, set by the page's client script and
         // read back on a post-back before the page loads.
         protected override void OnInit(EventArgs e)

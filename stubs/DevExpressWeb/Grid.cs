@@ -17,7 +17,7 @@ namespace DevExpress.Web
 
     public class Paddings { public Unit Padding { get; set; } public Unit PaddingLeft { get; set; } public Unit PaddingRight { get; set; } public Unit PaddingTop { get; set; } public Unit PaddingBottom { get; set; } }
     public class BorderSettings { public BorderStyle BorderStyle { get; set; } public Unit BorderWidth { get; set; } public System.Drawing.Color BorderColor { get; set; } }
-    public class AppearanceStyle : TableItemStyle { public Paddings Paddings { get; } = new Paddings(); public BorderSettings Border { get; } = new BorderSettings(); }
+    public partial class AppearanceStyle : TableItemStyle { public Paddings Paddings { get; } = new Paddings(); public BorderSettings Border { get; } = new BorderSettings(); public new DevExpress.Utils.DefaultBoolean Wrap { get { return base.Wrap ? DevExpress.Utils.DefaultBoolean.True : DevExpress.Utils.DefaultBoolean.False; } set { base.Wrap = value != DevExpress.Utils.DefaultBoolean.False; } } }
     public class EditPropertiesBase { public string DisplayFormatString { get; set; } public object DataSource { get; set; } public string TextField { get; set; } public string ValueField { get; set; } }
     public class GridViewDataColumnSettings { public DevExpress.Utils.DefaultBoolean AllowHeaderFilter { get; set; } public DevExpress.Utils.DefaultBoolean AllowSort { get; set; } public DevExpress.Utils.DefaultBoolean AllowAutoFilter { get; set; } }
 
@@ -57,7 +57,7 @@ namespace DevExpress.Web
     }
     public class GridViewDataDateColumn : GridViewDataColumn { public GridViewDataDateColumn() { } public GridViewDataDateColumn(string f) : base(f) { } public EditPropertiesBase PropertiesDateEdit { get { return PropertiesEdit; } } }
     public class GridViewDataComboBoxColumn : GridViewDataColumn { public GridViewDataComboBoxColumn() { } public GridViewDataComboBoxColumn(string f) : base(f) { } public EditPropertiesBase PropertiesComboBox { get { return PropertiesEdit; } } }
-    public class GridViewDataImageColumn : GridViewDataColumn { public GridViewDataImageColumn() { } public GridViewDataImageColumn(string f) : base(f) { } }
+    public partial class GridViewDataImageColumn : GridViewDataColumn { public GridViewDataImageColumn() { } public GridViewDataImageColumn(string f) : base(f) { } }
     public enum GridCommandButtonRenderMode { Default, Link, Image, Button }
     public class GridViewCommandColumn : GridViewColumn { public bool ShowSelectCheckbox { get; set; } public GridCommandButtonRenderMode ButtonRenderMode { get; set; } }
     public enum GridViewEditingMode { Inline, EditForm, EditFormAndDisplayRow, PopupEditForm, Batch }
@@ -93,7 +93,7 @@ namespace DevExpress.Web
 
     public class GridViewBehaviorSettings { public bool AllowGroup { get; set; } = true; public bool AllowFocusedRow { get; set; } public bool AllowSort { get; set; } = true; public bool AllowSelectSingleRowOnly { get; set; } public bool AllowSelectByRowClick { get; set; } }
     public class GridViewTextSettings { public string EmptyDataRow { get; set; } }
-    public class GridViewSettings { public bool ShowFooter { get; set; } public bool ShowPreview { get; set; } public bool ShowColumnHeaders { get; set; } = true; public int VerticalScrollableHeight { get; set; } public GridLines GridLines { get; set; } }
+    public class GridViewSettings { public bool ShowFooter { get; set; } public bool ShowPreview { get; set; } public bool ShowColumnHeaders { get; set; } = true; public int VerticalScrollableHeight { get; set; } public GridLines GridLines { get; set; } public GridViewStatusBarMode ShowFilterBar { get; set; } }
     public class GridViewBatchEditSettings { public GridViewBatchEditMode EditMode { get; set; } }
     public class GridViewEditingSettings { public int EditFormColumnCount { get; set; } = 2; public GridViewEditingMode Mode { get; set; } public GridViewBatchEditSettings BatchEditSettings { get; } = new GridViewBatchEditSettings(); }
     public class GridViewPagerSettings { public int PageSize { get; set; } = 10; public PagerMode Mode { get; set; } }
@@ -183,7 +183,7 @@ namespace DevExpress.Web
         public int ScrollToVisibleIndexOnClient { get; set; } = -1;
     }
 
-    public class ASPxGridView : ASPxGridBase, IPostBackEventHandler
+    public partial class ASPxGridView : ASPxGridBase, IPostBackEventHandler
     {
         readonly List<object> rows = new List<object>();
         readonly Dictionary<string, GridViewDataItemTemplateContainer> cells = new Dictionary<string, GridViewDataItemTemplateContainer>();
@@ -354,11 +354,12 @@ namespace DevExpress.Web
         }
 
         /// <summary>A post-back to the grid: "SELECT|i" selects (and focuses) a row, "CUSTOMBUTTON|id|i" a custom
-        /// button, anything else is the custom callback's parameter.</summary>
+        /// button, "INSERTROW|values" a new row (GridEditing.cs), anything else is the custom callback's parameter.</summary>
         public void RaisePostBackEvent(string eventArgument)
         {
             string[] p = (eventArgument ?? "").Split('|');
             if (p[0] == "SELECT" && p.Length > 1) { int i = int.Parse(p[1]); if (SettingsBehavior.AllowSelectSingleRowOnly) Selection.UnselectAll(); Selection.SelectRow(i); FocusedRowIndex = i; }
+            else if (p[0] == "INSERTROW" && p.Length > 1) InsertRow(eventArgument.Substring(10));
             else if (p[0] == "CUSTOMBUTTON" && p.Length > 2) CustomButtonCallback?.Invoke(this, new ASPxGridViewCustomButtonCallbackEventArgs { ButtonID = p[1], VisibleIndex = int.Parse(p[2]) });
             else CustomCallback?.Invoke(this, new ASPxGridViewCustomCallbackEventArgs(eventArgument));
         }
@@ -391,6 +392,7 @@ namespace DevExpress.Web
                     if (d != null && !string.IsNullOrEmpty(d.PropertiesEdit.DisplayFormatString) && v != null && !(v is DBNull))
                         text = string.Format(d.PropertiesEdit.DisplayFormatString.Contains("{") ? d.PropertiesEdit.DisplayFormatString : "{0:" + d.PropertiesEdit.DisplayFormatString + "}", v);
                     var cell = new TableCell { Text = cells.ContainsKey(i + "|" + c.Index) ? "" : HttpUtility.HtmlEncode(text) };
+                    if (c is GridViewDataImageColumn && cell.Text != "") cell.Text = "<img src=\"" + HttpUtility.HtmlAttributeEncode(text) + "\" alt=\"\" />";   // an image column shows the image its value names
                     cell.Attributes["data-field"] = c.FieldName ?? c.Name ?? "";
                     tr.Cells.Add(cell);
                     if (d != null) HtmlDataCellPrepared?.Invoke(this, new ASPxGridViewTableDataCellEventArgs(cell, d, i, key, v) { Grid = this });
@@ -435,14 +437,6 @@ namespace DevExpress.Web
         public event EventHandler<DevExpress.Web.Data.ASPxDataDeletingEventArgs> RowDeleting;
         public event EventHandler<DevExpress.Web.Data.ASPxDataDeletedEventArgs> RowDeleted;
         protected override void OnInit(EventArgs e) { base.OnInit(e); CustomCallback += EditCommand; }
-        protected override void OnPreRender(EventArgs e) { base.OnPreRender(e); if (IsEditing) EnsureEditForm(); }
-        protected override object SaveViewState() { return new Pair(base.SaveViewState(), EditingRowVisibleIndex); }
-        protected override void LoadViewState(object savedState)
-        {
-            var p = savedState as Pair;
-            base.LoadViewState(p == null ? savedState : p.First);
-            if (p != null && p.Second is int i && i >= 0) StartEdit(i);
-        }
         void EnsureEditForm()
         {
             if (editForm != null || Templates.EditForm == null) return;

@@ -17,10 +17,14 @@ namespace EvlaVia.Classes
         public bool blnquicksearch { get; set; }
         /// <summary>Files under a retention policy are listed too.</summary>
         public bool blnShowRetentionRecords { get; set; }
+        /// <summary>A report's search (ReportViewer): JalraVex's search for the report strreportid.</summary>
+        public bool blnFromReport { get; set; }
+        public string strreportid { get; set; }
         public enum ECalledFrom { FromEvlaVia, FromProfileSearch }
         public ECalledFrom StrCalledFrom { get; set; }
 
-        /// <summary>Empty SAVESEARCH and SSPROFILE tables (the columns of SAVESEARCH and SAVESEARCHPROFILE).</summary>
+        /// <summary>Empty SAVESEARCH and SSPROFILE tables (the columns of SAVESEARCH and SAVESEARCHPROFILE, with the
+        /// profile's and index's names and the index's type).</summary>
         public DataSet CreateSaveSearch()
         {
             var ds = new DataSet();
@@ -73,6 +77,7 @@ namespace EvlaVia.Classes
                 Assign(search, ss.Rows[ss.Rows.Count - 1]);
                 if (StrCalledFrom == ECalledFrom.FromProfileSearch) search.CalledFrom = JalraVex.Search.eCalledFrom.FromProfileSearch;
                 else if (blnquicksearch) search.CalledFrom = JalraVex.Search.eCalledFrom.FromQuickSearch;
+                if (blnFromReport) { search.CalledFrom = JalraVex.Search.eCalledFrom.FromReport; search.ReportID = strreportid ?? ""; }
                 search.Archived = blnShowRetentionRecords || search.Archived;
                 var profiles = new List<JalraVex.SearchProfile>();
                 if (dsSaveSearch.Tables["SSPROFILE"] != null)
