@@ -299,19 +299,6 @@ namespace DevExpress.Web
                 writer.RenderEndTag();
             }
         }
-        // the list's items are kept across post-backs (a list bound once on the first load still has them)
-        protected override object SaveViewState()
-        {
-            object[] items = Items.Select(i => (object)new object[] { i.Text, i.Value, i.ImageUrl }).ToArray();
-            return new Pair(base.SaveViewState(), items.Length == 0 ? null : items);
-        }
-        protected override void LoadViewState(object savedState)
-        {
-            var p = savedState as Pair;
-            base.LoadViewState(p == null ? savedState : p.First);
-            if (p != null && p.Second is object[] items && Items.Count == 0)
-                foreach (object[] i in items) Items.Add(new ListEditItem((string)i[0], i[1], (string)i[2]));
-        }
     }
 
     public class ASPxComboBox : ASPxListEdit

@@ -101,7 +101,7 @@ namespace DevExpress.Web.ASPxRichEdit
             DocumentId = form[UniqueID + "$Id"];
             string fmt = form[UniqueID + "$Fmt"];
             if (DocumentFormat == null && !string.IsNullOrEmpty(fmt)) DocumentFormat = fmt;
-            Content = IsText ? System.Text.Encoding.UTF8.GetBytes(form[UniqueID] ?? "") : Convert.FromBase64String(form[UniqueID + "$B64"] ?? "");
+            Content = IsText ? System.Text.Encoding.UTF8.GetBytes(form[UniqueID + "$Text"] ?? "") : Convert.FromBase64String(form[UniqueID + "$B64"] ?? "");
         }
         protected override void RenderContents(System.Web.UI.HtmlTextWriter writer)
         {
@@ -114,7 +114,7 @@ namespace DevExpress.Web.ASPxRichEdit
                 writer.RenderEndTag();
             }
             if (!IsText) return;
-            writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Name, UniqueID);
+            writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Name, UniqueID + "$Text");
             writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Rows, "20");
             writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Cols, "100");
             writer.RenderBeginTag(System.Web.UI.HtmlTextWriterTag.Textarea);

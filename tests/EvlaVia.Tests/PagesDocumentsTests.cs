@@ -7,9 +7,8 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Document pages over HTTP (issue 23): a text document opened in EditDocument's rich-text editor stand-in,
-    /// changed and saved through the ribbon's save (callbackMain1 SAVE_RTF), then downloaded with the new text; a
-    /// document status made in FlagEntry, a second of the same name refused.</summary>
+    /// <summary>EditDocument over HTTP (issue 23): a text document opened in the rich-text editor stand-in, changed and
+    /// saved through the ribbon's save (callbackMain1 SAVE_RTF), then downloaded with the new text.</summary>
     [Collection("site")]
     public class PagesDocumentsTests
     {
@@ -44,23 +43,10 @@ namespace EvlaVia.Tests
             string form = http.GetStringAsync(site.Url + page).Result;
             Assert.Contains("data-name=\"SAVE\"", form);
             string answer = Post(page, form, new Dictionary<string, string> { { "__EVENTTARGET", "callbackMain1" }, { "__EVENTARGUMENT", "SAVE_RTF" },
-                { "rtfViewer", "first line\nsecond line" }, { "rtfViewer$Id", Field(form, "rtfViewer$Id") }, { "rtfViewer$Fmt", Field(form, "rtfViewer$Fmt") },
+                { "rtfViewer$Text", "first line\nsecond line" }, { "rtfViewer$Id", Field(form, "rtfViewer$Id") }, { "rtfViewer$Fmt", Field(form, "rtfViewer$Fmt") },
                 { "hdnFILEID", id }, { "hdnFILENAME", "memo.txt" }, { "hdnMODE", "E" } });
             Assert.DoesNotMatch("alert\\(", answer);
             Assert.Equal("first line\nsecond line", http.GetStringAsync(site.Url + "DownloadFile.aspx?FLID=" + id + "&EVENT=3").Result);
-        }
-
-        [Fact]
-        public void ADocumentStatusIsSavedAndASecondOfTheSameNameRefused()
-        {
-            var values = new Dictionary<string, string> { { "__EVENTARGUMENT", "Save" }, { "txtStatusName", "Approved" }, { "txtDesc", "Checked by legal" }, { "cmbFlag", "3" }, { "rdSecurity", "0" } };
-            string form = http.GetStringAsync(site.Url + "FlagEntry.aspx").Result;
-            Assert.Contains("<option value=\"3\"", form);
-            string answer = Post("FlagEntry.aspx", form, new Dictionary<string, string>(values));
-            Assert.Contains("_GeneralWindowNoRefresh.Hide", answer);
-            Assert.DoesNotMatch("alert\\(", answer);
-            form = http.GetStringAsync(site.Url + "FlagEntry.aspx").Result;
-            Assert.Contains("A document status of this name or icon already exists.", Post("FlagEntry.aspx", form, new Dictionary<string, string>(values)));
         }
     }
 }

@@ -47,8 +47,10 @@ namespace EvlaVia.Tests
             // the index "Client": ACME on offer.txt, Globex on a second file of the cabinet
             Sql("INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE) VALUES ('PR0901', 'Client', 'TEXT')");
             Sql("INSERT INTO FILEPROPERTIES (FILEID, PROPERTYID, PROPERTYVALUE) VALUES ('FL00000001', 'PR0901', 'ACME')");
-            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000901', 'invoice.txt', 'Invoice', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x68656C6C6F, 'N')");
-            Sql("INSERT INTO FILEPROPERTIES (FILEID, PROPERTYID, PROPERTYVALUE) VALUES ('FL00000901', 'PR0901', 'Globex')");
+            var upload = new MultipartFormDataContent();
+            upload.Add(new ByteArrayContent(System.Text.Encoding.UTF8.GetBytes("invoice")), "file", "invoice.txt");
+            string invoice = http.PostAsync(site.Url + "UploadFile.aspx?FolderID=FD00000001", upload).Result.Content.ReadAsStringAsync().Result.Trim();
+            Sql("INSERT INTO FILEPROPERTIES (FILEID, PROPERTYID, PROPERTYVALUE) VALUES ('" + invoice + "', 'PR0901', 'Globex')");
 
             const string page = "AdvancedSearch.aspx";
             string form = http.GetStringAsync(site.Url + page).Result;
