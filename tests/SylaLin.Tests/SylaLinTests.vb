@@ -13,8 +13,8 @@ Partial Public NotInheritable Class SqlServerFixture
             "INSERT INTO PROFILE (PROFILEID,PROFILENAME,PROFILEDESC,ISLIVE) VALUES ('PF0001','Letter','',0)",
             "INSERT INTO PROPERTIES (PROPERTYID,PROPERTYNAME,DATATYPE) VALUES ('PR0001','Customer','Text')",
             "INSERT INTO PROFILEPROPERTIES (PROFILEID,PROPERTYID,REQUIREDFIELD,SEQUENCE) VALUES ('PF0001','PR0001',0,1)",
-            "INSERT INTO SCAN_SETTING (SCAN_SETTING_ID,SCANSETTINGNAME,OWNER,SCANFROM,SCANNER,SCANMODE,QUALITY,PAPERSIZE,FILEFORMAT,FEEDER,FILE_SEPTR,[OPTION],FILLING_MANUAL,DEF_FILE_NAME) " &
-            "VALUES ('SC000001','Feeder, blank page splits','UR0001','SCANNER','Folder scanner','0','0','0','.TIF',1,0,'99','True','-1')"}
+            "INSERT INTO SCAN_SETTING (SCAN_SETTING_ID,SCANSETTINGNAME,OWNER,SCANFROM,SCANNER,SCANMODE,QUALITY,PAPERSIZE,FILEFORMAT,FEEDER,FILE_SEPTR,[OPTION],FILLING_MANUAL,DEF_FILE_NAME,SKIPBLANKPAGETHRESH) " &
+            "VALUES ('SC000001','Feeder, blank page splits','UR0001','SCANNER','Folder scanner','Black and white','Fast (100 dpi)','A4','TIFF- LZW (*.tif)',1,0,'99','True','-1',99)"}
             Exec(c, sql)
         Next
     End Sub
@@ -55,46 +55,184 @@ Public Class SylaLinTests
         Assert.Equal("admin", DVImport.MainModule.strUserName)
     End Sub
 
-    ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page.
-    <Fact(Skip:="the scan saves page 1 and asks what next; after scan more, the blank page opens document 2 and BatchScan stops in its Catch: getExtension finds strfileformat empty (the job's FILEFORMAT was not taken up) and EndsWith(Nothing) throws")>
-    Public Sub AScanOfThreePagesSplitsAtTheBlankPageIntoTwoDocuments()
+    ' The scanner stand-in's folder (DVSB_SCANNER_DIR): white pages with a line of text and a red square, page 2 blank.
+    Private Shared Sub ScannerFolder(ByVal n As Integer)
         Dim dir As String = Path.Combine(Path.GetTempPath(), "sylalin-scan-" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(dir)
-        For i As Integer = 1 To 3
+        For i As Integer = 1 To n
             Using b As New Drawing.Bitmap(200, 260), g = Drawing.Graphics.FromImage(b)
                 g.Clear(Drawing.Color.White)
-                If i <> 2 Then g.DrawString("Page " & i & " of the scan", New Drawing.Font("DejaVu Sans", 14), Drawing.Brushes.Black, 10, 40)
+                If i <> 2 Then
+                    g.DrawString("Page " & i & " of the scan", New Drawing.Font("DejaVu Sans", 14), Drawing.Brushes.Black, 10, 40)
+                    g.FillRectangle(Drawing.Brushes.Red, 150, 200, 40, 40)
+                End If
                 b.Save(Path.Combine(dir, i & ".png"), Drawing.Imaging.ImageFormat.Png)
             End Using
         Next
         Environment.SetEnvironmentVariable("DVSB_SCANNER_DIR", dir)
+    End Sub
+
+    ' The page ticked in the thumbnails is edited by the ribbon's image tools: negated (kept as the page's next file),
+    ' then made grey, then black-and-white.
+    <Fact>
+    Public Sub TheImageToolsEditTheSelectedPage()
+        ScannerFolder(1)
         DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
         JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
-        Dim docs As String() = Nothing, pages As Integer
+        Dim nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+        Dim before As String = Nothing, negated As String = Nothing, colours As New List(Of String)
         Using b As New Boxes
-            ' after each sheet the station asks what next: scan more, until the folder is used up
-            b.On(Of frmdialogscan)(Sub(d)
-                                       CType(GetType(frmdialogscan).GetProperty("btnScanMore", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d), DevExpress.XtraEditors.SimpleButton).PerformClick()
-                                   End Sub)
+            b.On(Of frmdialogscan)(Sub(d) CType(GetType(frmdialogscan).GetProperty("btnScanMore", nf).GetValue(d), DevExpress.XtraEditors.SimpleButton).PerformClick())
             b.On(Of frmgdpict_scanner)(Sub(f)
-                                           Dim prof = CType(GetType(frmgdpict_scanner).GetProperty("PropProfSim", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ProfileProperty.ProfileProperty)
-                                           CType(GetType(ProfileProperty.ProfileProperty).GetProperty("lkpProfile", Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(prof), DevExpress.XtraEditors.LookUpEdit).EditValue = "PF0001"
-                                           Dim btn = CType(GetType(frmgdpict_scanner).GetProperty("btnScan", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), DevExpress.XtraEditors.SimpleButton)
-                                           btn.PerformClick()
-                                           ' the pages are finished by the post-scan thread, which hands them to the window
-                                           For i As Integer = 1 To 50
+                                           Dim item = Function(n As String) CType(GetType(frmgdpict_scanner).GetProperty(n, nf).GetValue(f), DevExpress.XtraBars.BarItem)
+                                           Dim prof = CType(GetType(frmgdpict_scanner).GetProperty("PropProfSim", nf).GetValue(f), ProfileProperty.ProfileProperty)
+                                           CType(GetType(ProfileProperty.ProfileProperty).GetProperty("lkpProfile", nf).GetValue(prof), DevExpress.XtraEditors.LookUpEdit).EditValue = "PF0001"
+                                           CType(GetType(frmgdpict_scanner).GetProperty("btnScan", nf).GetValue(f), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                                           For i As Integer = 1 To 30
                                                Application.DoEvents()
                                                Threading.Thread.Sleep(100)
                                            Next
-                                           Dim ds = CType(GetType(frmgdpict_scanner).GetProperty("dsscan", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(f), DataSet)
-                                           docs = ds.Tables("MASTER").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("DOCNAME"))).ToArray
-                                           pages = ds.Tables("CHILD").Rows.Count
+                                           Dim page As DataRow = CType(GetType(frmgdpict_scanner).GetProperty("dsscan", nf).GetValue(f), DataSet).Tables("CHILD").Rows(0)
+                                           before = CStr(page("FILENAME"))
+                                           ' the user ticks the page in the thumbnails
+                                           Dim viewer = CType(GetType(frmgdpict_scanner).GetProperty("sylaLin", nf).GetValue(f), DVImageViewer.DVViewer)
+                                           CType(GetType(DVImageViewer.DVViewer).GetProperty("mainGallery", nf).GetValue(viewer), DevExpress.XtraBars.Ribbon.GalleryControl).Gallery.Groups(0).Items(0).Checked = True
+                                           item("tbtnNegate").PerformClick()
+                                           negated = CStr(page("FILENAME"))
+                                           Dim square = Function() As Drawing.Color
+                                                            Using bmp As New Drawing.Bitmap(New MemoryStream(File.ReadAllBytes(CStr(page("FILENAME")).Replace("\", "/"))))
+                                                                Return bmp.GetPixel(170, 220)
+                                                            End Using
+                                                        End Function
+                                           colours.Add(square().Name)
+                                           For Each tool As String In {"tbtnGrayS", "tbtnBnW"}
+                                               item(tool).PerformClick()
+                                               Dim c As Drawing.Color = square()
+                                               colours.Add(If(c.R = c.G AndAlso c.G = c.B, "grey " & If(c.R = 0 OrElse c.R = 255, "black or white", "shade"), c.Name))
+                                           Next
                                            f.Close()
                                        End Sub)
             MainModule.Main()
         End Using
         Environment.SetEnvironmentVariable("DVSB_SCANNER_DIR", Nothing)
-        ' the blank page separates and is not kept
-        Assert.Equal("2 documents, 2 pages", docs.Length & " documents, " & pages & " pages")
+        Assert.NotEqual(before, negated)
+        ' red turned cyan, then a shade of grey, then black or white
+        Assert.Equal({"ff00ffff", "grey shade", "grey black or white"}, colours.ToArray)
+    End Sub
+
+    ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page. The
+    ' documents are filed into a folder of the tree with a profile and imported into the repository.
+    <Fact>
+    Public Sub AScanOfThreePagesSplitsAtTheBlankPageIntoTwoDocumentsThatAreImported()
+        ScannerFolder(3)
+        DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
+        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
+        Dim pages As String = Nothing, left As Integer = -1, again As Boolean
+        Dim nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+        Using b As New Boxes
+            ' after each sheet the station asks what next: scan more, until the folder is used up
+            b.On(Of frmdialogscan)(Sub(d)
+                                       CType(GetType(frmdialogscan).GetProperty("btnScanMore", nf).GetValue(d), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                                   End Sub)
+            b.On(Of frmgdpict_scanner)(Sub(f)
+                                           ' the folder Invoices under the drawer Main, then the profile
+                                           Dim tree = CType(GetType(frmgdpict_scanner).GetProperty("trvLocation", nf).GetValue(f), DevExpress.XtraTreeList.TreeList)
+                                           tree.Nodes(0).Nodes(0).Expanded = True
+                                           tree.FocusedNode = tree.Nodes(0).Nodes(0).Nodes(0)
+                                           Dim prof = CType(GetType(frmgdpict_scanner).GetProperty("PropProfSim", nf).GetValue(f), ProfileProperty.ProfileProperty)
+                                           CType(GetType(ProfileProperty.ProfileProperty).GetProperty("lkpProfile", nf).GetValue(prof), DevExpress.XtraEditors.LookUpEdit).EditValue = "PF0001"
+                                           CType(GetType(frmgdpict_scanner).GetProperty("btnScan", nf).GetValue(f), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                                           ' the pages are finished by the post-scan thread, which hands them to the window
+                                           For i As Integer = 1 To 50
+                                               Application.DoEvents()
+                                               Threading.Thread.Sleep(100)
+                                           Next
+                                           Dim ds = CType(GetType(frmgdpict_scanner).GetProperty("dsscan", nf).GetValue(f), DataSet)
+                                           pages = String.Join(",", ds.Tables("MASTER").Rows.Cast(Of DataRow).Select(Function(r) ds.Tables("CHILD").Select("DOCID=" & CStr(r("DOCID"))).Length))
+                                           ' the file name box holds a name (the documents keep the names the scan gave them)
+                                           CType(GetType(frmgdpict_scanner).GetProperty("mrusim_filename", nf).GetValue(f), Control).Text = "Letter"
+                                           CType(GetType(frmgdpict_scanner).GetProperty("btnSimImport", nf).GetValue(f), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                                           For i As Integer = 1 To 30
+                                               Application.DoEvents()
+                                               Threading.Thread.Sleep(100)
+                                           Next
+                                           left = ds.Tables("MASTER").Rows.Count
+                                           again = CType(GetType(frmgdpict_scanner).GetProperty("btnScan", nf).GetValue(f), Control).CanSelect
+                                           f.Close()
+                                       End Sub)
+            MainModule.Main()
+        End Using
+        Environment.SetEnvironmentVariable("DVSB_SCANNER_DIR", Nothing)
+        ' the blank page opens the second document and, as the job skips blank pages, is not kept
+        Assert.Equal("1,1", pages)
+        ' both documents are filed in Invoices with the profile
+        Assert.Equal(2, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM CONTAINER WHERE FOLDERID='FD00000001' AND PROFID='PF0001'")))
+        ' the station's batch is emptied and the next batch can be scanned
+        Assert.Equal(0, left)
+        Assert.True(again)
+    End Sub
+
+    ' A new scan job made in the scan-job dialog (copied from the feeder job, switched to the flatbed) is saved and
+    ' shown again, as saved, when the dialog is opened anew.
+    <Fact>
+    Public Sub AScanJobIsSavedAndLoadedThroughTheScanJobDialog()
+        DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
+        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
+        Dim nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+        Dim opened As Integer = 0, shown As String = Nothing
+        Dim c = Function(f As Form, n As String) CType(f.GetType().GetProperty(n, nf).GetValue(f), Control)
+        Using b As New Boxes
+            b.On(Of frmNewScanSettings)(Sub(d)
+                                            c(d, "txtnName").Text = "Flatbed letters"
+                                            CType(c(d, "lkpscansettings"), DevExpress.XtraEditors.LookUpEdit).EditValue = "SC000001"
+                                            CType(c(d, "btnOk"), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                                        End Sub)
+            b.On(Of frmScanJobs)(Sub(d)
+                                     opened += 1
+                                     If opened = 1 Then
+                                         CType(c(d, "btnaddjob"), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                                         CType(c(d, "rdgFeeder"), DevExpress.XtraEditors.RadioGroup).SelectedIndex = 1
+                                         CType(c(d, "ChkAutoFile"), DevExpress.XtraEditors.CheckEdit).Checked = False
+                                         CType(c(d, "btnSave"), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                                     Else
+                                         Dim lkp = CType(c(d, "lkpscanjobs"), DevExpress.XtraEditors.LookUpEdit)
+                                         lkp.EditValue = "SC000002"
+                                         shown = lkp.Text & ", feeder option " & CType(c(d, "rdgFeeder"), DevExpress.XtraEditors.RadioGroup).SelectedIndex
+                                     End If
+                                     d.Close()
+                                 End Sub)
+            b.On(Of frmgdpict_scanner)(Sub(f)
+                                           Dim item = CType(GetType(frmgdpict_scanner).GetProperty("tbtnScanSettings", nf).GetValue(f), DevExpress.XtraBars.BarButtonItem)
+                                           item.PerformClick()
+                                           item.PerformClick()
+                                           f.Close()
+                                       End Sub)
+            MainModule.Main()
+        End Using
+        Assert.Equal("Flatbed letters|0|" & CStr(SqlServerFixture.Scalar("SELECT FILEFORMAT FROM SCAN_SETTING WHERE SCAN_SETTING_ID='SC000001'")),
+                     CStr(SqlServerFixture.Scalar("SELECT SCANSETTINGNAME + '|' + CAST(FEEDER AS VARCHAR(5)) + '|' + FILEFORMAT FROM SCAN_SETTING WHERE SCAN_SETTING_ID='SC000002'")))
+        Assert.Equal("Flatbed letters, feeder option 1", shown)
+    End Sub
+
+    ' The OCR menu takes the language pressed once its recognition data is here (fetched from this machine's
+    ' tesseract data when missing), and releases the language pressed before.
+    <Fact>
+    Public Sub TheOcrMenuTakesTheLanguagePressed()
+        DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
+        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
+        Dim nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+        Dim taken As New List(Of String)
+        Using b As New Boxes(DialogResult.Yes)
+            b.On(Of frmgdpict_scanner)(Sub(f)
+                                           Dim btn = Function(n As String) CType(GetType(frmgdpict_scanner).GetProperty(n, nf).GetValue(f), DevExpress.XtraBars.BarButtonItem)
+                                           For Each n As String In {"popbtnOCREnglish", "popbtnOCRGerman"}
+                                               btn(n).PerformClick()
+                                               taken.Add(CStr(GetType(frmgdpict_scanner).GetField("ocrLang", nf).GetValue(f)) & " " & btn("popbtnOCREnglish").Down)
+                                           Next
+                                           f.Close()
+                                       End Sub)
+            MainModule.Main()
+        End Using
+        Assert.Equal({"eng True", "deu False"}, taken.ToArray)
     End Sub
 End Class
