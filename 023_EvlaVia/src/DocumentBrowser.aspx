@@ -8,7 +8,25 @@
 <head runat="server"><title>Browse</title><link rel="stylesheet" href="css/site.css" />
 <script type="text/javascript">
   function HideProcessWindow() { }
-  function Expand(id, path) { __doPostBack('', 'ExpandGrid##' + id + '##' + path); }
+  function Expand(id, path) { var f = document.getElementById('ddlFilter'); __doPostBack('', 'ExpandGrid##' + id + '##' + path + '####' + (f && f.value ? f.value : '*.*')); }
+  // a row click picks the item (several with openmode 3), a double click opens a folder
+  function PickRow(tr) {
+    var many = <%= Request.QueryString["openmode"] == "3" ? "true" : "false" %>, id = tr.getAttribute('data-key');
+    var name = (tr.querySelector('td[data-field=NAME]') || {}).textContent || '', img = tr.querySelector('td[data-field=ICON] img');
+    var ids = many ? document.getElementById('HdnFFIDs').value.split('#').filter(String) : [], names = many ? document.getElementById('TxtFileNames').value.split(';').filter(String) : [], icons = many ? document.getElementById('HdnIconPaths').value.split('#').filter(String) : [];
+    var at = ids.indexOf(id);
+    if (at >= 0) { ids.splice(at, 1); names.splice(at, 1); icons.splice(at, 1); tr.className = ''; }
+    else { ids.push(id); names.push(name); icons.push(img ? img.getAttribute('src') : ''); if (!many) Array.prototype.forEach.call(document.querySelectorAll('#GrdMain tr'), function (r) { r.className = ''; }); tr.className = 'dxgvFocusedRow'; }
+    document.getElementById('HdnFFIDs').value = ids.join('#'); document.getElementById('TxtFileNames').value = names.join(';'); document.getElementById('HdnIconPaths').value = icons.join('#');
+  }
+  function JoinRows() {
+    Array.prototype.forEach.call(document.querySelectorAll('#GrdMain tr[data-key]'), function (tr) {
+      tr.onclick = function () { PickRow(tr); };
+      tr.ondblclick = function () { var id = tr.getAttribute('data-key'); if (id.indexOf('FL') != 0) Expand(id, (tr.querySelector('td[data-field=NAME]') || {}).textContent || ''); };
+    });
+  }
+  window.addEventListener('load', JoinRows);
+  if (window.Sys && Sys.WebForms) Sys.WebForms.PageRequestManager.getInstance().add_endRequest(JoinRows);
   function SelectDocs() {
     var target = window.opener || window.parent;
     if (target && target !== window) target.__doPostBack('', 'AddDocs::' + document.getElementById('HdnFFIDs').value.split('#').join(',') + '::' + document.getElementById('TxtFileNames').value.split(';').join(',') + '::' + document.getElementById('HdnIconPaths').value.split('#').join(','));
