@@ -1053,12 +1053,14 @@ GO
 
 -- frmCopyWF.cmdOK_Click: WF_CREATEWORKFLOWBYID copies workflow @WFID under the name @WFNAME: the WFMASTER row, its steps and their
 -- transitions, with new IDs in the form the business layer gives them (WF/SI/TI and eight digits). Transitions
--- that move to a copied step, and steps that take a copied transition automatically, point at the copies.
-CREATE PROCEDURE WF_CREATEWORKFLOWBYID @WFID VARCHAR(10), @WFNAME NVARCHAR(MAX)
+-- that move to a copied step, and steps that take a copied transition automatically, point at the copies. The web
+-- client's WFList sends the WFID alone: its copy keeps the workflow's name.
+CREATE PROCEDURE WF_CREATEWORKFLOWBYID @WFID VARCHAR(10), @WFNAME NVARCHAR(MAX) = NULL
 AS
 BEGIN
     SET NOCOUNT ON
     DECLARE @NEWWFID VARCHAR(10), @N INT, @OLDID VARCHAR(10)
+    IF @WFNAME IS NULL SELECT @WFNAME = WFNAME FROM WFMASTER WHERE WFID = @WFID
     SELECT @N = ISNULL(MAX(CAST(SUBSTRING(WFID, 3, 8) AS INT)), 0) + 1 FROM WFMASTER
     SET @NEWWFID = 'WF' + RIGHT('0000000' + CAST(@N AS VARCHAR(8)), 8)
     INSERT INTO WFMASTER (

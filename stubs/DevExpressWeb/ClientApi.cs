@@ -23,20 +23,14 @@ namespace DevExpress.Web
     public partial class ASPxGridView
     {
         bool boundNow;
-        protected override void OnPreRender(EventArgs e)
-        {
-            EnsureBound();
-            base.OnPreRender(e);
-        }
         void EnsureBound()
         {
             if (boundNow || Page == null || !Page.IsPostBack) return;
             boundNow = true;
             DataBind();
         }
-        protected override void OnInit(EventArgs e)
+        void TakeFocusedRow()   // at Init (GridState.cs)
         {
-            base.OnInit(e);
             DataBound += delegate { boundNow = true; };
             int i;
             if (Page != null && Page.IsPostBack && int.TryParse(Page.Request.Form[UniqueID + "$FocusedRow"], out i) && i >= 0)

@@ -437,7 +437,6 @@ namespace DevExpress.Web
         public event EventHandler<DevExpress.Web.Data.ASPxDataUpdatingEventArgs> RowUpdating;
         public event EventHandler<DevExpress.Web.Data.ASPxDataDeletingEventArgs> RowDeleting;
         public event EventHandler<DevExpress.Web.Data.ASPxDataDeletedEventArgs> RowDeleted;
-        protected override void OnInit(EventArgs e) { base.OnInit(e); CustomCallback += EditCommand; }
         void EnsureEditForm()
         {
             if (editForm != null || Templates.EditForm == null) return;

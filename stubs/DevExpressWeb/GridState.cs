@@ -15,13 +15,15 @@ namespace DevExpress.Web
         /// <summary>The page's handler that hands the grid its data (the grid binds itself only when it has one).</summary>
         public new event EventHandler DataBinding { add { handsData = true; base.DataBinding += value; } remove { base.DataBinding -= value; } }
         protected override void OnDataBinding(EventArgs e) { boundThisRequest = true; base.OnDataBinding(e); }
+        // The grid's overrides in one place: the edit form's command and editing row (Grid.cs), the focused row and the
+        // binding in a post-back (ClientApi.cs), the kept columns (here).
+        protected override void OnInit(EventArgs e) { base.OnInit(e); CustomCallback += EditCommand; TakeFocusedRow(); }
         protected override void OnPreRender(EventArgs e)
         {
+            if (savedColumns != null && !boundThisRequest && handsData && Columns.Count == 0) RestoreColumns();   // unless the page made its columns again itself
+            if (!boundThisRequest) EnsureBound();
             base.OnPreRender(e);
             if (IsEditing) EnsureEditForm();
-            if (savedColumns == null || boundThisRequest || !handsData) return;
-            if (Columns.Count == 0) RestoreColumns();   // unless the page made its columns again itself
-            DataBind();
         }
         protected override object SaveViewState()
         {

@@ -115,5 +115,14 @@ namespace EvlaVia.Tests
             Assert.Contains("ConfirmValidate('SI♠Check')", refused);
             Assert.Equal(0, Sql("SELECT COUNT(*) FROM WFMASTER WHERE WFNAME = 'Untidy'"));
         }
+
+        [Fact]
+        public void TheWorkflowListCopiesTheFocusedWorkflow()
+        {
+            Sql("INSERT INTO WFMASTER (WFID, WFNAME, WFDESC, CREATEDBY) VALUES ('WF00000951', 'Abstract review', 'One step', 'UR0001')");
+            LogIn();
+            Post("WFList.aspx", Get("WFList.aspx"), new Dictionary<string, string> { { "__EVENTTARGET", "callbackMain" }, { "__EVENTARGUMENT", "CreateCopy" }, { "GrdMain$FocusedRow", "0" } });
+            Assert.Equal(2, Sql("SELECT COUNT(*) FROM WFMASTER WHERE WFNAME = 'Abstract review'"));   // WFList sends the WFID alone
+        }
     }
 }
