@@ -147,8 +147,8 @@ Public Class ThumbnailHelper
             End Try
 
             ' Reached when no cached or readable thumbnail exists. A missing source file throws
-            ' here and is not caught.
-            Using img As Image = Image.FromFile(fileName)
+            ' here and is not caught. The page's Windows-style name is read with the platform's separator.
+            Using img As Image = Image.FromFile(fileName.Replace("\"c, Path.DirectorySeparatorChar))
                 thumb = CreateThumbnail(img, fileName, length, thumbPath, thumbSize)
             End Using
         End If

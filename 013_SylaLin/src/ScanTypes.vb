@@ -486,3 +486,36 @@ Partial Public Class frmgdpict_scanner
         End Try
     End Sub
 End Class
+
+Partial Public Class frmgdpict_scanner
+    ''' <summary>The delete commands of the thumbnails, through the viewer's own: the pages ticked, the documents selected.</summary>
+    Private Sub tbtnDelPg_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnDelPg.ItemClick, popbtnDelpage.ItemClick
+        sylaLin.DeleteSelectedPages()
+        enable_Disable_Import(0)
+    End Sub
+
+    Private Sub tbtnDeleteDoc_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnDeleteDoc.ItemClick, popDocDelete.ItemClick
+        sylaLin.DeleteSelectedDocuments()
+        enable_Disable_Import(0)
+    End Sub
+
+    ''' <summary>From the focused page to the end of its document.</summary>
+    Private Sub tbtnDeletetillend_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnDeletetillend.ItemClick
+        sylaLin.DeletePagesTillEnd()
+        enable_Disable_Import(0)
+    End Sub
+
+    ''' <summary>The page view's first, previous, next and last page of the document shown, shown as page view shows a page.</summary>
+    Private Sub tbtnPageNav_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnFirstPg.ItemClick, tbtnPrevPg.ItemClick, tbtnNextPg.ItemClick, tbtnLastPg.ItemClick
+        ResetTrackers()
+        sylaLin.MovePosition(If(e.Item Is tbtnFirstPg, DVImageViewer.DVViewer.MoveTo.MoveFirst, If(e.Item Is tbtnPrevPg, DVImageViewer.DVViewer.MoveTo.MovePrevious, If(e.Item Is tbtnNextPg, DVImageViewer.DVViewer.MoveTo.MoveNext, DVImageViewer.DVViewer.MoveTo.MoveLast))))
+        tbtnPageView_CheckedChanged(sender, e)
+    End Sub
+
+    ''' <summary>The focused document merged into the previous or the next one (the viewer's MergeDocument); the emptied document goes.</summary>
+    Private Sub tbtnMerge_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnMrgPrev.ItemClick, tbtnMrgNext.ItemClick, popbtndocMergeprev.ItemClick, popbtndocMergNext.ItemClick
+        sylaLin.MergeDocument(If(e.Item Is tbtnMrgPrev OrElse e.Item Is popbtndocMergeprev, DVImageViewer.DVViewer.MergeTo.MovePrevious, DVImageViewer.DVViewer.MergeTo.MoveNext))
+        sylaLin.DeleteAllEmptyDocument()
+        enable_Disable_Import(0)
+    End Sub
+End Class
