@@ -172,6 +172,51 @@ Public Class SylaLinTests
         Assert.True(again)
     End Sub
 
+    ' The delete commands of the thumbnails: the page ticked goes from its document, then the document selected goes
+    ' with its pages; the batch keeps the rest.
+    <Fact>
+    Public Sub TheDeleteCommandsTakeTheTickedPageAndTheSelectedDocumentOutOfTheBatch()
+        ScannerFolder(4)
+        DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
+        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
+        Dim nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+        Dim steps As New List(Of String), messages As List(Of String), shown As Integer
+        Using b As New Boxes
+            b.On(Of frmdialogscan)(Sub(d) CType(GetType(frmdialogscan).GetProperty("btnScanMore", nf).GetValue(d), DevExpress.XtraEditors.SimpleButton).PerformClick())
+            b.On(Of frmgdpict_scanner)(Sub(f)
+                                           Dim item = Function(n As String) CType(GetType(frmgdpict_scanner).GetProperty(n, nf).GetValue(f), DevExpress.XtraBars.BarItem)
+                                           Dim prof = CType(GetType(frmgdpict_scanner).GetProperty("PropProfSim", nf).GetValue(f), ProfileProperty.ProfileProperty)
+                                           CType(GetType(ProfileProperty.ProfileProperty).GetProperty("lkpProfile", nf).GetValue(prof), DevExpress.XtraEditors.LookUpEdit).EditValue = "PF0001"
+                                           CType(GetType(frmgdpict_scanner).GetProperty("btnScan", nf).GetValue(f), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                                           For i As Integer = 1 To 50
+                                               Application.DoEvents()
+                                               Threading.Thread.Sleep(100)
+                                           Next
+                                           Dim ds = CType(GetType(frmgdpict_scanner).GetProperty("dsscan", nf).GetValue(f), DataSet)
+                                           Dim viewer = CType(GetType(frmgdpict_scanner).GetProperty("sylaLin", nf).GetValue(f), DVImageViewer.DVViewer)
+                                           Dim gallery = CType(GetType(DVImageViewer.DVViewer).GetProperty("mainGallery", nf).GetValue(viewer), DevExpress.XtraBars.Ribbon.GalleryControl).Gallery
+                                           Dim state = Sub() steps.Add(String.Join(",", ds.Tables("MASTER").Select("", "ORDERID").Select(Function(r) ds.Tables("CHILD").Select("DOCID=" & CStr(r("DOCID"))).Length)) & " shown " & String.Join(",", gallery.Groups.Cast(Of DevExpress.XtraBars.Ribbon.GalleryItemGroup).Select(Function(g) g.Items.Count)))
+                                           state()
+                                           ' the user ticks the second document's first page and deletes it
+                                           Dim page = CType(gallery.Groups(1).Items(0).Tag, DVImageViewer.DVViewer.PageDetails)
+                                           viewer.SetPageFocus(page.DocId, page.PageId)
+                                           shown = b.Texts.Count
+                                           item("tbtnDelPg").PerformClick()
+                                           state()
+                                           ' then selects the first document and deletes it
+                                           viewer.SetDocumentFocus(CInt(ds.Tables("MASTER").Select("", "ORDERID")(0)("DOCID")))
+                                           item("tbtnDeleteDoc").PerformClick()
+                                           state()
+                                           f.Close()
+                                       End Sub)
+            MainModule.Main()
+            messages = b.Texts.Skip(shown).ToList
+        End Using
+        Environment.SetEnvironmentVariable("DVSB_SCANNER_DIR", Nothing)
+        Assert.Equal({"1,2 shown 1,2", "1,1 shown 1,1", "1 shown 1"}, steps.ToArray)
+        Assert.Empty(messages)
+    End Sub
+
     ' A new scan job made in the scan-job dialog (copied from the feeder job, switched to the flatbed) is saved and
     ' shown again, as saved, when the dialog is opened anew.
     <Fact>
