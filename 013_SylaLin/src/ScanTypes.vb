@@ -507,7 +507,6 @@ Partial Public Class frmgdpict_scanner
 
     ''' <summary>The page view's first, previous, next and last page of the document shown, shown as page view shows a page.</summary>
     Private Sub tbtnPageNav_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnFirstPg.ItemClick, tbtnPrevPg.ItemClick, tbtnNextPg.ItemClick, tbtnLastPg.ItemClick
-        ResetTrackers()
         sylaLin.MovePosition(If(e.Item Is tbtnFirstPg, DVImageViewer.DVViewer.MoveTo.MoveFirst, If(e.Item Is tbtnPrevPg, DVImageViewer.DVViewer.MoveTo.MovePrevious, If(e.Item Is tbtnNextPg, DVImageViewer.DVViewer.MoveTo.MoveNext, DVImageViewer.DVViewer.MoveTo.MoveLast))))
         tbtnPageView_CheckedChanged(sender, e)
     End Sub
