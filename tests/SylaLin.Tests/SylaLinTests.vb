@@ -80,7 +80,7 @@ Public Class SylaLinTests
         DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
         JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
         Dim nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
-        Dim before As String = Nothing, negated As String = Nothing, colours As New List(Of String)
+        Dim before As String = Nothing, negated As String = Nothing, colours As New List(Of String), thumbCyan As Boolean
         Using b As New Boxes
             b.On(Of frmdialogscan)(Sub(d) CType(GetType(frmdialogscan).GetProperty("btnScanMore", nf).GetValue(d), DevExpress.XtraEditors.SimpleButton).PerformClick())
             b.On(Of frmgdpict_scanner)(Sub(f)
@@ -96,9 +96,14 @@ Public Class SylaLinTests
                                            before = CStr(page("FILENAME"))
                                            ' the user ticks the page in the thumbnails
                                            Dim viewer = CType(GetType(frmgdpict_scanner).GetProperty("sylaLin", nf).GetValue(f), DVImageViewer.DVViewer)
-                                           CType(GetType(DVImageViewer.DVViewer).GetProperty("mainGallery", nf).GetValue(viewer), DevExpress.XtraBars.Ribbon.GalleryControl).Gallery.Groups(0).Items(0).Checked = True
+                                           Dim thumb = CType(GetType(DVImageViewer.DVViewer).GetProperty("mainGallery", nf).GetValue(viewer), DevExpress.XtraBars.Ribbon.GalleryControl).Gallery.Groups(0).Items(0)
+                                           thumb.Checked = True
                                            item("tbtnNegate").PerformClick()
                                            negated = CStr(page("FILENAME"))
+                                           ' the page's thumbnail is redrawn from the edited file: the red square shows cyan
+                                           Using t As New Drawing.Bitmap(thumb.Image)
+                                               thumbCyan = Enumerable.Range(0, t.Width * t.Height).Select(Function(k) t.GetPixel(k Mod t.Width, k \ t.Width)).Any(Function(c) c.R < 80 AndAlso c.G > 180 AndAlso c.B > 180)
+                                           End Using
                                            Dim square = Function() As Drawing.Color
                                                             Using bmp As New Drawing.Bitmap(New MemoryStream(File.ReadAllBytes(CStr(page("FILENAME")).Replace("\", "/"))))
                                                                 Return bmp.GetPixel(170, 220)
@@ -118,6 +123,7 @@ Public Class SylaLinTests
         Assert.NotEqual(before, negated)
         ' red turned cyan, then a shade of grey, then black or white
         Assert.Equal({"ff00ffff", "grey shade", "grey black or white"}, colours.ToArray)
+        Assert.True(thumbCyan)
     End Sub
 
     ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page. The
