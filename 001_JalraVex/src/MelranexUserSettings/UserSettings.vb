@@ -124,14 +124,15 @@ Namespace MelranexUserSettings
         Private ReadOnly htCurrent As New Hashtable(StringComparer.OrdinalIgnoreCase)
         Private ReadOnly htDefault As New Hashtable(StringComparer.OrdinalIgnoreCase)
 
-        ''' <summary>Loads the user's current values.</summary>
+        ''' <summary>Loads the user's current values; a value the user has none of falls back to his default, else to the
+        ''' defaults user UR0000's (the rows a new user gets hold no values).</summary>
         Public Sub New(ByVal UserID As String, ByVal ControlUseAt As UseAt)
             _UserID = UserID
             _UseAt = ControlUseAt
             Try
-                For Each dr As DataRow In QueryTable("SELECT TAGCODE,DEFAULTVALUE,CURRENTVALUE FROM USER_SETTINGS WHERE USERID=@USERID", "USERID", UserID).Rows
-                    htDefault(CStr(dr("TAGCODE")).Trim) = If(IsDBNull(dr("DEFAULTVALUE")), Nothing, dr("DEFAULTVALUE"))
-                    htCurrent(CStr(dr("TAGCODE")).Trim) = If(IsDBNull(dr("CURRENTVALUE")), Nothing, dr("CURRENTVALUE"))
+                For Each dr As DataRow In QueryTable("SELECT USERID,TAGCODE,DEFAULTVALUE,CURRENTVALUE FROM USER_SETTINGS WHERE USERID IN (@USERID,'UR0000') ORDER BY CASE WHEN USERID='UR0000' THEN 0 ELSE 1 END", "USERID", UserID).Rows
+                    If Not IsDBNull(dr("DEFAULTVALUE")) Then htDefault(CStr(dr("TAGCODE")).Trim) = dr("DEFAULTVALUE")
+                    If CStr(dr("USERID")).Trim = UserID Then htCurrent(CStr(dr("TAGCODE")).Trim) = If(IsDBNull(dr("CURRENTVALUE")), Nothing, dr("CURRENTVALUE"))
                 Next
             Catch ex As Exception
                 WriteLogError(If(ControlUseAt = UseAt.Server, LogLocation.Server, LogLocation.Client), ex)
@@ -169,6 +170,7 @@ Namespace MelranexUserSettings
             End If
             Dim strTag As String = TagCode(prop)
             If htCurrent.ContainsKey(strTag) AndAlso htCurrent(strTag) IsNot Nothing Then Return htCurrent(strTag)
+            If htDefault(strTag) IsNot Nothing Then Return htDefault(strTag)
             Return DefaultValue
         End Function
 
@@ -195,7 +197,7 @@ Namespace MelranexUserSettings
         End Sub
 
         Private Function Setting(ByVal strTag As String) As String
-            Return CStr(htCurrent(strTag) & "")
+            Return CStr(If(htCurrent(strTag), htDefault(strTag)) & "")
         End Function
 
         Public Property WebLogOutOnBrowserIdle As Integer

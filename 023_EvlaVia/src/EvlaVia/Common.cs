@@ -244,7 +244,8 @@ namespace EvlaVia
 
         /// <summary>The right on a listed file or folder from the security rows of its security id (USERID, URIGHTS:
         /// one Y/N per right), as 055's FileFolderRight reads them: the owner holds every right, a row of the user
-        /// decides, else any of the user's groups with the right grants it; without rows the database decides.</summary>
+        /// decides, else any of the user's groups with the right grants it (rows of other users and groups are not
+        /// his); without rows the database decides.</summary>
         static bool SecurityRowsRight(string Secuid, string OwnId, RIGHT FR, string UID, string fileID, DataRow[] drsecTable)
         {
             if (string.IsNullOrEmpty(Secuid)) return FileFolderRight(fileID, FR, UID);
@@ -253,8 +254,12 @@ namespace EvlaVia
             if (drsecTable == null || drsecTable.Length == 0)
                 return string.IsNullOrEmpty(fileID) ? false : FileFolderRight(fileID, FR, UID);
             bool group = false;
+            DataTable mine;
+            using (var db = Open()) mine = Table(db, "SELECT GROUPID FROM USERGROUP WHERE USERID = @p0", UID);
             foreach (DataRow r in drsecTable)
             {
+                string who = Convert.ToString(r["USERID"]).Trim();
+                if (who != UID && mine.Select("GROUPID = '" + who.Replace("'", "''") + "'").Length == 0) continue;
                 bool yes = Convert.ToString(r["URIGHTS"]).Length >= j && Convert.ToString(r["URIGHTS"])[j - 1] == 'Y';
                 if (Convert.ToString(r["USERID"]).StartsWith("UR")) return yes;
                 group |= yes;

@@ -1,0 +1,78 @@
+using System.Collections.Generic;
+using System.Net;
+using System.Net.Http;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>A user who is no administrator in the explorer, then the document pages of issue 23 (preview, notes,
+    /// quick e-mail) over HTTP.</summary>
+    [Collection("site")]
+    public class PagesDocumentsViewTests
+    {
+        readonly SiteFixture site;
+        public PagesDocumentsViewTests(SiteFixture site) { this.site = site; }
+
+        object Sql(string sql)
+        {
+            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
+            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
+            {
+                c.Open();
+                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
+            }
+        }
+
+        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
+
+        string Post(HttpClient http, string page, string html, Dictionary<string, string> values)
+        {
+            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
+            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
+            if (!values.ContainsKey("__EVENTARGUMENT")) values["__EVENTARGUMENT"] = "";
+            return WebUtility.HtmlDecode(http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result);
+        }
+
+        HttpClient Login(string user)
+        {
+            var http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer() }) { Timeout = System.TimeSpan.FromMinutes(5) };
+            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
+            Post(http, "Default.aspx", http.GetStringAsync(site.Url + "Default.aspx").Result, new Dictionary<string, string> { { "txtUserName", user }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
+            return http;
+        }
+
+        /// <summary>A web user in a group (no settings of his own, as a new user has), the group's rights on the
+        /// cabinet "Ledger" (a file in it) and none on "Payroll".</summary>
+        void AddClerk()
+        {
+            if (Sql("SELECT COUNT(*) FROM USERMASTER WHERE USERID = 'UR0007'").ToString() != "0") return;
+            foreach (string sql in new[] {
+                "INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR0007', 'BOOKKEEPER', PASSWARD, 'N', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'",
+                "INSERT INTO GROUPMASTER (GROUPID, GROUPNAME) VALUES ('GR0007', 'Bookkeepers')",
+                "INSERT INTO USERGROUP (GROUPID, USERID) VALUES ('GR0007', 'UR0007')",
+                "INSERT INTO SECURITYTEMPLATE (SECURITYID, USERID, URIGHTS) VALUES ('SE00000971', 'GR0001', 'YYYYYYYYYYYY')",
+                "INSERT INTO SECURITYTEMPLATE (SECURITYID, USERID, URIGHTS) VALUES ('SE00000971', 'GR0007', 'YYYYYNNNNNNN')",
+                "INSERT INTO SECURITYTEMPLATE (SECURITYID, USERID, URIGHTS) VALUES ('SE00000972', 'GR0001', 'YYYYYYYYYYYY')",
+                "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG, SECURITYID) VALUES ('FD00000971', 'Ledger', '0', GETDATE(), GETDATE(), 'UR0001', 1, 1, 'N', 'SE00000971')",
+                "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG, SECURITYID) VALUES ('FD00000972', 'Payroll', '0', GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N', 'SE00000972')",
+                "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG, SECURITYID) VALUES ('FL00000971', 'journal.txt', 'Journal', 'FD00000971', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x68656C6C6F, 'N', 'SE00000971')" })
+                Sql(sql);
+        }
+
+        [Fact]
+        public void AUserWhoIsNoAdministratorReachesTheExplorerAndSeesOnlyWhatHisGroupMayList()
+        {
+            AddClerk();
+            HttpClient http = Login("BOOKKEEPER");
+            string main = WebUtility.HtmlDecode(http.GetStringAsync(site.Url + "Main.aspx").Result);
+            Assert.Contains("data-key=\"0\"", main);
+            Assert.DoesNotContain("Object reference not set", main);
+            string root = Post(http, "Main.aspx", main, new Dictionary<string, string> { { "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##" }, { "TreeMain", "0" } });
+            Assert.Matches("<td[^>]*>Ledger</td>", root);
+            Assert.DoesNotMatch("<td[^>]*>Payroll</td>", root);
+            string ledger = Post(http, "Main.aspx", root, new Dictionary<string, string> { { "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##" }, { "TreeMain", "FD00000971|0" } });
+            Assert.Matches("<td[^>]*>journal.txt</td>", ledger);
+        }
+    }
+}
