@@ -105,3 +105,7 @@ GO
 INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('WEBHOST', '-1')
 INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('EXTNODENAME', 'Document Vault')
 GO
+-- 023 (Main's preview panel): the largest PDF, in bytes as CONTAINER.FILESIZE, the web client previews (larger ones
+-- show "too large to preview"); 30 MB, the site's upload limit.
+INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('MAXPDFSIZEWEBPREVIEW', '31457280')
+GO

@@ -81,7 +81,7 @@
   <dx:ASPxLoadingPanel ID="lpMainGrid" runat="server" />
   <dx:SplitterContentControl ID="SplitterContentControl1" runat="server" />
   <asp:UpdatePanel ID="UPMainPreview" runat="server" UpdateMode="Conditional" OnUnload="UPMainPreview_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-  <dx:ASPxCallbackPanel ID="cbViewer" runat="server" />
+  <dx:ASPxCallbackPanel ID="cbViewer" runat="server" OnCallback="cbpdf_Callback" />
   <dx:ASPxLabel ID="ASPxLabel1" runat="server" />
   <dx:ASPxButton ID="btnFullScreen" runat="server" />
   <dx:ASPxButton ID="btnPreviewPDF" runat="server" />

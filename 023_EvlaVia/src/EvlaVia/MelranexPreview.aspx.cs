@@ -53,7 +53,7 @@ namespace EvlaVia
                     objFileStream.Write(bytFileContent, 0, bytFileContent.Length);
                     objFileStream.Close();
 
-                    MyIframe.Attributes.Add("src", "http://docs.google.com/gview?url=http://files.example/Temp/" + DirectoryPath + dtFileDetail.Rows[0]["FILENAME"].ToString() + "&embedded=true");     
+                    MyIframe.Attributes.Add("src", ConfigurationManager.AppSettings["PreviewHost"] + Request.Url.GetLeftPart(UriPartial.Authority) + Request.ApplicationPath.TrimEnd('/') + "/Temp/" + DirectoryPath + dtFileDetail.Rows[0]["FILENAME"].ToString() + "&embedded=true");     
                 }                
             }
             catch (Exception ex)
