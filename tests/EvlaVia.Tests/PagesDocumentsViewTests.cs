@@ -74,5 +74,38 @@ namespace EvlaVia.Tests
             string ledger = Post(http, "Main.aspx", root, new Dictionary<string, string> { { "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##" }, { "TreeMain", "FD00000971|0" } });
             Assert.Matches("<td[^>]*>journal.txt</td>", ledger);
         }
+
+        [Fact]
+        public void ANoteAddedToADocumentGoesOnTopOfItsNotesWhichAUserWithoutTheOverwriteRightCannotChange()
+        {
+            AddClerk();
+            Sql("UPDATE CONTAINER SET NOTES = 'Opened in May' WHERE FILEID = 'FL00000971'");
+            HttpClient http = Login("BOOKKEEPER");
+            string page = WebUtility.HtmlDecode(http.GetStringAsync(site.Url + "DocumentNotes.aspx?FFID=FL00000971").Result);
+            Assert.Contains("Opened in May", page);
+            // the group may add versions (right 5) but not overwrite (right 7): the notes he posts back changed are not kept
+            string saved = Post(http, "DocumentNotes.aspx?FFID=FL00000971", page, new Dictionary<string, string> { { "TxtNotes", "rewritten" }, { "TxtNewNotes", "Balanced in June" }, { "BtnSaved", "Save" } });
+            string notes = Sql("SELECT NOTES FROM CONTAINER WHERE FILEID = 'FL00000971'").ToString();
+            Assert.Contains("Balanced in June", notes);
+            Assert.EndsWith("Opened in May", notes.Trim());
+            Assert.DoesNotContain("rewritten", notes);
+            Assert.Contains("Balanced in June", saved);
+        }
+
+        [Fact]
+        public void AQuickEmailQueuesTheDocumentForTheAlertServiceAndIsRefusedWithoutARecipient()
+        {
+            AddClerk();
+            Sql("UPDATE USERMASTER SET EMAIL = 'bookkeeper@example.test', EMAILID = 'bookkeeper@example.test' WHERE USERID = 'UR0007'");
+            HttpClient http = Login("BOOKKEEPER");
+            const string page = "QuickEmail.aspx?FFID=FL00000971&FILENAME=journal.txt&Path=";
+            string form = WebUtility.HtmlDecode(http.GetStringAsync(site.Url + page).Result);
+            Assert.Contains("journal.txt", form);
+            var mail = new Dictionary<string, string> { { "__EVENTARGUMENT", "Send" }, { "txtToEmail", "" }, { "txtCC", "" }, { "txtBcc", "" }, { "txtSubject", "Journal" }, { "txtMessage", "The journal is attached." } };
+            Assert.Contains("Please enter the recipient", Post(http, page, form, new Dictionary<string, string>(mail)));
+            mail["txtToEmail"] = "auditor@example.test";
+            Post(http, page, form, mail);
+            Assert.Equal("FL00000971", Sql("SELECT ATTACHFILEID FROM EMAILALERTQUEUE WHERE EMAILTO = 'auditor@example.test' AND EMAILSUBJECT = 'Journal' AND EMAILFROM = 'bookkeeper@example.test' AND SENDSTATUS = 'PENDING'"));
+        }
     }
 }
