@@ -56,7 +56,9 @@ namespace EvlaVia.Tests
                 "INSERT INTO SECURITYTEMPLATE (SECURITYID, USERID, URIGHTS) VALUES ('SE00000972', 'GR0001', 'YYYYYYYYYYYY')",
                 "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG, SECURITYID) VALUES ('FD00000971', 'Ledger', '0', GETDATE(), GETDATE(), 'UR0001', 1, 1, 'N', 'SE00000971')",
                 "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG, SECURITYID) VALUES ('FD00000972', 'Payroll', '0', GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N', 'SE00000972')",
-                "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG, SECURITYID) VALUES ('FL00000971', 'journal.txt', 'Journal', 'FD00000971', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x68656C6C6F, 'N', 'SE00000971')" })
+                "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG, SECURITYID) VALUES ('FL00000971', 'journal.txt', 'Journal', 'FD00000971', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x68656C6C6F, 'N', 'SE00000971')",
+                "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG, SECURITYID, DOCUMENTTYPE) VALUES ('FL00000972', 'ledger.pdf', 'Ledger', 'FD00000971', GETDATE(), GETDATE(), 'UR0001', 9, 1, 1, 0x255044462D312E340A, 'N', 'SE00000971', '0')",
+                "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG, SECURITYID, DOCUMENTTYPE) VALUES ('FL00000973', 'salaries.pdf', 'Salaries', 'FD00000972', GETDATE(), GETDATE(), 'UR0001', 9, 1, 1, 0x255044462D312E340A, 'N', 'SE00000972', '0')" })
                 Sql(sql);
         }
 
@@ -73,6 +75,27 @@ namespace EvlaVia.Tests
             Assert.DoesNotMatch("<td[^>]*>Payroll</td>", root);
             string ledger = Post(http, "Main.aspx", root, new Dictionary<string, string> { { "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##" }, { "TreeMain", "FD00000971|0" } });
             Assert.Matches("<td[^>]*>journal.txt</td>", ledger);
+        }
+
+        [Fact]
+        public void ThePreviewPanelShowsAPdfOfTheExplorerAndPdfblobSendsItsContent()
+        {
+            AddClerk();
+            HttpClient http = Login("BOOKKEEPER");
+            string main = WebUtility.HtmlDecode(http.GetStringAsync(site.Url + "Main.aspx").Result);
+            string ledger = Post(http, "Main.aspx", main, new Dictionary<string, string> { { "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##" }, { "TreeMain", "FD00000971|0" } });
+            // a click on the PDF's row: the viewer panel's callback with "<id>||<name>||<checked out by another>"
+            string shown = Post(http, "Main.aspx", ledger, new Dictionary<string, string> { { "__EVENTTARGET", "cbViewer" }, { "__EVENTARGUMENT", "FL00000972||ledger.pdf||0" },
+                { "TreeMain", "FD00000971|0" }, { "hdnAppMode", "Explorer" }, { "xlsSize", "{\"xlsHeight\":600,\"xlsWidth\":800}" } });
+            Assert.Contains("FL00000972♠ledger.pdf♠", shown);
+            HttpResponseMessage pdf = http.GetAsync(site.Url + "pdfblob.aspx").Result;
+            Assert.Equal("application/pdf", pdf.Content.Headers.ContentType.MediaType);
+            Assert.Equal("%PDF-1.4\n", System.Text.Encoding.ASCII.GetString(pdf.Content.ReadAsByteArrayAsync().Result));
+            // a PDF of a cabinet his group holds no rights on is not shown, and nothing is left to send
+            string none = Post(http, "Main.aspx", shown, new Dictionary<string, string> { { "__EVENTTARGET", "cbViewer" }, { "__EVENTARGUMENT", "FL00000973||salaries.pdf||0" },
+                { "TreeMain", "FD00000972|0" }, { "hdnAppMode", "Explorer" }, { "xlsSize", "{\"xlsHeight\":600,\"xlsWidth\":800}" } });
+            Assert.DoesNotContain("salaries.pdf♠", none);
+            Assert.DoesNotContain("%PDF", http.GetStringAsync(site.Url + "pdfblob.aspx").Result);
         }
 
         [Fact]

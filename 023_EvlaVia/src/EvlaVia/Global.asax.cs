@@ -61,6 +61,8 @@ namespace EvlaVia
             DevExpress.Web.ASPxWebControl.BackwardCompatibility.DataControlAllowReadUnlistedFieldsFromClientApiDefaultValue = true;
             // a web server has no desktop: GalbeRio logs its errors instead of showing them in message boxes
             GalbeRio.ModMain.show_error = false;
+            // the file kinds the preview panel shows (GalbeRio's CanOpenbyDevExpress reads them)
+            GalbeRio.ModMain.FillGDPictureSupoortedExtensions();
             EvlaVia.Main.Application_Start();
         }
 
