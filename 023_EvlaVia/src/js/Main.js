@@ -13,3 +13,24 @@ function RefreshTreeFromProperty() { __doPostBack('', 'FillGrid_EXPLORERMODE##')
 // a grid row's hover image: the plain grid draws none
 function AddImage(row) { }
 function RemoveImage(row) { }
+// The preview panel (Main's cbpdf_Callback on cbViewer): a click on a document's row (which posts the row's selection)
+// asks, once the page is back, for its preview ("<id>||<name>||0"); a PDF it may show is named in hdnPDFFileData
+// ("id♠name♠..."), and GetFileData opens it in the PDF viewer's frame through ViewPdf and pdfblob.
+function GetFileData(id, name) {
+  var f = field('pdfviewer1_ifrmPDFViewer'); f.style.width = '100%'; f.style.height = '600px';
+  f.src = 'ViewPdf.aspx?file=' + encodeURIComponent('pdfblob.aspx?FID=' + id + '&FNAME=' + encodeURIComponent(name));
+}
+document.addEventListener('click', function (e) {
+  var row = e.target.closest ? e.target.closest('#GrdMain tr') : null, name = row && row.querySelector('td[data-field="NAME"]');
+  var path = row && row.querySelector('td[data-field="PATH"]'), id = path ? path.textContent.split('\\').pop() : '';
+  if (name && id.indexOf('FL') == 0) sessionStorage.setItem('preview', id + '||' + name.textContent + '||0');
+}, true);
+window.addEventListener('load', function () {
+  var data = JSON.parse(field('hdnPDFFileData').value || '{}').PDFILEDATA, ask = sessionStorage.getItem('preview');
+  var asked = (sessionStorage.getItem('asked') || '').split('||');
+  if (data && data.indexOf(asked[0]) == 0) GetFileData(asked[0], asked[1]);
+  if (!ask) return;
+  sessionStorage.removeItem('preview'); sessionStorage.setItem('asked', ask);
+  field('xlsSize').value = JSON.stringify({ xlsHeight: 600, xlsWidth: 800 });
+  __doPostBack('cbViewer', ask);
+});
