@@ -99,7 +99,7 @@
   <uc:PDFViewer ID="pdfviewer1" runat="server" />
   <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional" OnUnload="UpdatePanel1_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxButton ID="btnProfile" runat="server" />
-  <dx:ASPxButton ID="btnNotes" runat="server" />
+  <dx:ASPxButton ID="btnNotes" runat="server" Text="Notes" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ ShowNotesPanel(); }" /></dx:ASPxButton>
   <dx:ASPxButton ID="btnTask" runat="server" />
   <dx:ASPxButton ID="btnPreivew" runat="server" />
   <asp:UpdatePanel ID="UpFooter" runat="server" UpdateMode="Conditional" OnUnload="UpFooter_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>

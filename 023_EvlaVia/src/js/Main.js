@@ -34,3 +34,10 @@ window.addEventListener('load', function () {
   field('xlsSize').value = JSON.stringify({ xlsHeight: 600, xlsWidth: 800 });
   __doPostBack('cbViewer', ask);
 });
+// the right panel's Notes button: the notes of the document whose row is focused, else of the one last previewed
+// (DocNotes-RightPnl; its edit button opens DocumentNotes)
+function ShowNotesPanel() {
+  var path = document.querySelector('#GrdMain tr.dxgvFocusedRow td[data-field="PATH"]');
+  var id = path ? path.textContent.split('\\').pop() : (sessionStorage.getItem('asked') || '').split('||')[0];
+  if (id) window.open('DocNotes-RightPnl.aspx?FID=' + encodeURIComponent(id), 'DocNotes', 'width=420,height=520');
+}
