@@ -58,7 +58,8 @@ namespace EvlaVia.Tests
                 "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG, SECURITYID) VALUES ('FD00000972', 'Payroll', '0', GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N', 'SE00000972')",
                 "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG, SECURITYID) VALUES ('FL00000971', 'journal.txt', 'Journal', 'FD00000971', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x68656C6C6F, 'N', 'SE00000971')",
                 "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG, SECURITYID, DOCUMENTTYPE) VALUES ('FL00000972', 'ledger.pdf', 'Ledger', 'FD00000971', GETDATE(), GETDATE(), 'UR0001', 9, 1, 1, 0x255044462D312E340A, 'N', 'SE00000971', '0')",
-                "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG, SECURITYID, DOCUMENTTYPE) VALUES ('FL00000973', 'salaries.pdf', 'Salaries', 'FD00000972', GETDATE(), GETDATE(), 'UR0001', 9, 1, 1, 0x255044462D312E340A, 'N', 'SE00000972', '0')" })
+                "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG, SECURITYID, DOCUMENTTYPE) VALUES ('FL00000973', 'salaries.pdf', 'Salaries', 'FD00000972', GETDATE(), GETDATE(), 'UR0001', 9, 1, 1, 0x255044462D312E340A, 'N', 'SE00000972', '0')",
+                "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG, SECURITYID, DOCUMENTTYPE) VALUES ('FL00000974', 'stamp.png', 'Stamp', 'FD00000971', GETDATE(), GETDATE(), 'UR0001', 60, 1, 1, 0x89504E470D0A1A0A0000000D4948445200000001000000010802000000907753DE0000000C4944415478DA63F8CFC0000003010100C9FE92EF0000000049454E44AE426082, 'N', 'SE00000971', '0')" })
                 Sql(sql);
         }
 
@@ -91,6 +92,11 @@ namespace EvlaVia.Tests
             HttpResponseMessage pdf = http.GetAsync(site.Url + "pdfblob.aspx").Result;
             Assert.Equal("application/pdf", pdf.Content.Headers.ContentType.MediaType);
             Assert.Equal("%PDF-1.4\n", System.Text.Encoding.ASCII.GetString(pdf.Content.ReadAsByteArrayAsync().Result));
+            // an image: the image viewer's page shows the document as pdfblob sends it
+            string image = Post(http, "Main.aspx", shown, new Dictionary<string, string> { { "__EVENTTARGET", "cbViewer" }, { "__EVENTARGUMENT", "FL00000974||stamp.png||0" },
+                { "TreeMain", "FD00000971|0" }, { "hdnAppMode", "Explorer" }, { "xlsSize", "{\"xlsHeight\":600,\"xlsWidth\":800}" } });
+            string page = Regex.Match(image, "<img alt=\"\" style=\"max-width:100%\" src=\"(pdfblob.aspx[^\"]*)\"").Groups[1].Value;
+            Assert.Equal("image/png", http.GetAsync(site.Url + page).Result.Content.Headers.ContentType.MediaType);
             // a PDF of a cabinet his group holds no rights on is not shown, and nothing is left to send
             string none = Post(http, "Main.aspx", shown, new Dictionary<string, string> { { "__EVENTTARGET", "cbViewer" }, { "__EVENTARGUMENT", "FL00000973||salaries.pdf||0" },
                 { "TreeMain", "FD00000972|0" }, { "hdnAppMode", "Explorer" }, { "xlsSize", "{\"xlsHeight\":600,\"xlsWidth\":800}" } });
