@@ -46,6 +46,7 @@ namespace DevExpress.Web
         public string PopUp { get { return this["PopUp"]; } set { this["PopUp"] = value; } }
         public string TokensChanged { get { return this["TokensChanged"]; } set { this["TokensChanged"] = value; } }
         public IEnumerable<KeyValuePair<string, string>> All { get { return handlers; } }
+        public string CommandExecuted { get { return this["CommandExecuted"]; } set { this["CommandExecuted"] = value; } }
     }
 
     public class BackwardCompatibilitySettings
@@ -54,7 +55,7 @@ namespace DevExpress.Web
     }
 
     /// <summary>Base of the controls: a client name, client-visible flag, JS properties and client events, written into the page.</summary>
-    public class ASPxWebControl : WebControl
+    public partial class ASPxWebControl : WebControl
     {
         public ASPxWebControl() : base(HtmlTextWriterTag.Div) { }
         public ASPxWebControl(HtmlTextWriterTag tag) : base(tag) { }

@@ -69,7 +69,7 @@ namespace DevExpress.Web
             SetPostedText(postCollection[postDataKey]);
             return before != Convert.ToString(Value);
         }
-        public void RaisePostDataChangedEvent() { ValueChanged?.Invoke(this, EventArgs.Empty); }
+        public virtual void RaisePostDataChangedEvent() { ValueChanged?.Invoke(this, EventArgs.Empty); }
 
         public static void ClearEditorsInContainer(Control container)
         {
@@ -460,9 +460,10 @@ namespace DevExpress.Web
             var posted = postCollection.GetValues(InputName) ?? new string[0];
             bool now = posted.Contains(UniqueID), changed = now != Checked;
             Checked = now;
-            if (changed) CheckedChanged?.Invoke(this, EventArgs.Empty);
             return changed;
         }
+        // raised once all posted values are loaded, as the page raises its controls' change events
+        public override void RaisePostDataChangedEvent() { base.RaisePostDataChangedEvent(); CheckedChanged?.Invoke(this, EventArgs.Empty); }
     }
     public class ASPxRadioButton : ASPxCheckBox
     {
@@ -600,7 +601,7 @@ namespace DevExpress.Web
             UploadedFiles.Clear();
             var files = HttpContext.Current.Request.Files;
             for (int i = 0; i < files.Count; i++)
-                if (files.AllKeys[i] == UniqueID) UploadedFiles.Add(new UploadedFile(files[i]));
+                if (files.AllKeys[i] == UniqueID && !string.IsNullOrEmpty(files[i].FileName)) UploadedFiles.Add(new UploadedFile(files[i]));   // a browser posts an empty part for a file input left empty
             return UploadedFiles.Count > 0;
         }
         public void RaisePostDataChangedEvent()
