@@ -56,6 +56,7 @@ http {
   client_body_temp_path $site-nginx/body; fastcgi_temp_path $site-nginx/fastcgi; proxy_temp_path $site-nginx/proxy;
   uwsgi_temp_path $site-nginx/uwsgi; scgi_temp_path $site-nginx/scgi;
   client_max_body_size 30m;
+  charset utf-8;   # Mono writes the pages in UTF-8 (its default response encoding) but names no charset
   server {
     listen 127.0.0.1:$port;
     root $site;
