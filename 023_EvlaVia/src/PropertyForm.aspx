@@ -104,7 +104,7 @@
     <dx:ASPxCheckBox ID="chkSecurity" runat="server" Text="Security" /><br />
     <dx:ASPxButton ID="btnRemoveSecurity" runat="server" Text="Remove Security" AutoPostBack="false" />
     <dx:ASPxButton ID="btnEditSecurity" runat="server" Text="Edit Security" AutoPostBack="false" />
-    <dx:ASPxButton ID="btnAddSecurity" runat="server" Text="Add Security" AutoPostBack="false" />
+    <dx:ASPxButton ID="btnAddSecurity" runat="server" Text="Add Security" AutoPostBack="false" ClientSideEvents-Click="function(){window.open('AddSecurity.aspx?MODE=N&amp;FFID=' + new URLSearchParams(location.search).get('FID'), 'AddSecurity');}" />
     <dx:ASPxLabel ID="lblOwnerName" runat="server" Text="Owner Name" />
     <asp:HiddenField ID="hdnOwnerId" runat="server" />
     <dx:ASPxLabel ID="lblOwner" runat="server" Text="Owner" />
