@@ -1809,3 +1809,10 @@ GO
 -- A kept version's note (023's version notes and its REST API's text search read and write it).
 ALTER TABLE FILEVERSION ADD VERSIONNOTE NVARCHAR(MAX) NULL
 GO
+-- Related documents and folders: FID is related to FIDBELONGSTO (023's RelationForm, 009's import of a mail with its
+-- attachments); a relation is listed from both sides.
+CREATE TABLE FILEFOLDERRELATION (
+    FID VARCHAR(10) NOT NULL,
+    FIDBELONGSTO VARCHAR(10) NOT NULL
+)
+GO
