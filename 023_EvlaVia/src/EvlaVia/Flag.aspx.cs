@@ -57,7 +57,7 @@ namespace EvlaVia
                     dtRemFlagIcon.Columns.Add(new DataColumn("FLAGID", System.Type.GetType("System.String")));
 
                     DataRow dr = null;
-                    string[] flag = Directory.GetFiles(Server.MapPath(@"~\images\Flags"), "*.png"); //get only png files
+                    string[] flag = Directory.GetFiles(Server.MapPath("~/images/Flags"), "*.png"); //get only png files
 
                     #region "Get Used Flags as Array "
 
