@@ -29,15 +29,16 @@ namespace DevExpress.Web
             foreach (GridViewColumn c in Columns)
                 cols.Add(new object[] { c.GetType().AssemblyQualifiedName, c.FieldName, c.Caption, c.Name, c.Visible, c.VisibleIndex, c.Width.ToString(),
                     (c as GridViewDataColumn)?.PropertiesEdit.DisplayFormatString });
-            return new object[] { base.SaveViewState(), cols.ToArray(), EditingRowVisibleIndex };
+            return new object[] { base.SaveViewState(), cols.ToArray(), EditingRowVisibleIndex, handsData ? null : SaveRows() };
         }
         protected override void LoadViewState(object state)
         {
             var s = state as object[];
-            if (s == null || s.Length != 3 || !(s[1] is object[])) { base.LoadViewState(state); return; }
+            if (s == null || s.Length != 4 || !(s[1] is object[])) { base.LoadViewState(state); return; }
             base.LoadViewState(s[0]);
             if (((object[])s[1]).Length > 0) savedColumns = (object[])s[1];
             if (s[2] is int i && i >= 0) StartEdit(i);   // the row being edited (Grid.cs's edit form)
+            if (s[3] is object[] kept) LoadRows(kept);
         }
         void RestoreColumns()
         {
