@@ -2669,6 +2669,7 @@ BEGIN
         END
         ELSE
             SELECT @ID = ISNULL(MAX(MAPID), 0) + 1 FROM PROFILEPROPMAPPING
+        IF @P1 > 1   -- an empty entry (a profile without mappings sends '♠') maps nothing
         INSERT INTO PROFILEPROPMAPPING (MAPID, PROFILEID, MAPPEDTO, FORMAT, FORMATNAME, LOCKED)
         VALUES (@ID, @PROFILEID, SUBSTRING(@MAPPEDTO, 1, @P1 - 1), SUBSTRING(@FORMAT, 1, @P2 - 1), SUBSTRING(@FORMATNAME, 1, @P3 - 1),
             CONVERT(BIT, SUBSTRING(@LOCKED, 1, @P5 - 1)))
