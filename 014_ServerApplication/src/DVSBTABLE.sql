@@ -1831,3 +1831,6 @@ CREATE TABLE FILEFOLDERRELATION (
     FIDBELONGSTO VARCHAR(10) NOT NULL
 )
 GO
+-- An icon's kind (setup stores 'F' file and 'D' folder icons; the web client's icon list and login page read it).
+ALTER TABLE ICONMASTER ADD ICONTYPE CHAR(1) NULL
+GO

@@ -299,11 +299,12 @@ namespace DevExpress.Web
                 writer.RenderEndTag();
             }
         }
-        // The items (bound or added by the page) are kept in the view state, as the editor keeps them across
-        // post-backs: an item is saved as its text, value, image and selection.
+        // The items the page adds one by one (Items.Add, not a bound data source) are kept in the view state, as the
+        // editor keeps them across post-backs; a list given in the markup is made again from it.
         protected override object SaveViewState()
         {
-            var items = Items.Select(i => (object)new object[] { i.Text, i.Value is DBNull ? null : i.Value, i.ImageUrl, i.Selected }).ToArray();
+            bool bound = DataSource != null || !string.IsNullOrEmpty(ValueField) || !string.IsNullOrEmpty(TextField);
+            var items = bound ? new object[0] : Items.Select(i => (object)new object[] { i.Text, i.Value is DBNull ? null : i.Value, i.ImageUrl }).ToArray();
             return new object[] { base.SaveViewState(), items };
         }
         protected override void LoadViewState(object state)
@@ -311,10 +312,8 @@ namespace DevExpress.Web
             var s = state as object[];
             if (s == null || s.Length != 2 || !(s[1] is object[])) { base.LoadViewState(state); return; }
             base.LoadViewState(s[0]);
-            var saved = (object[])s[1];
-            if (saved.Length == 0) return;
-            Items.Clear();
-            foreach (object[] i in saved) Items.Add(new ListEditItem((string)i[0], i[1], (string)i[2]) { Selected = (bool)i[3] });
+            if (Items.Count > 0) return;
+            foreach (object[] i in (object[])s[1]) Items.Add(new ListEditItem((string)i[0], i[1], (string)i[2]));
         }
     }
 

@@ -21,15 +21,15 @@ namespace EvlaVia.Tests
         public PagesSecurityTests(SiteFixture site)
         {
             this.site = site;
-            // a cabinet "Audits" with two documents, the group "Auditors" (its member AUDITOR) and the flag "Checked";
+            // a cabinet "Audits" with two documents, the group "Inspectors" (its member INSPECTOR) and the flag "Checked";
             // VISITOR has no rights on the cabinet (the users sign in as the administrator does)
             if (Sql("SELECT COUNT(*) FROM FOLDERSTRUCTURE WHERE FOLDERID = 'FD00000931'").ToString() == "0")
                 foreach (string sql in new[] {
                     "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('FD00000931', 'Audits', NULL, GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N')",
                     "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000931', 'report.txt', 'Report', 'FD00000931', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x61626364, 'N')",
                     "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000932', 'annex.txt', 'Annex', 'FD00000931', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x61626364, 'N')",
-                    "INSERT INTO GROUPMASTER (GROUPID, GROUPNAME, GROUPRIGHT) VALUES ('GR0093', 'Auditors', 'YYYNNNNNNNNN')",
-                    "INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR0093', 'AUDITOR', PASSWARD, 'N', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'",
+                    "INSERT INTO GROUPMASTER (GROUPID, GROUPNAME, GROUPRIGHT) VALUES ('GR0093', 'Inspectors', 'YYYNNNNNNNNN')",
+                    "INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR0093', 'INSPECTOR', PASSWARD, 'N', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'",
                     "INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR0094', 'VISITOR', PASSWARD, 'N', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'",
                     "INSERT INTO USERGROUP (USERID, GROUPID) VALUES ('UR0093', 'GR0093')",
                     "INSERT INTO FLAGMASTER (FLAGID, FLGNAME, FLAGIMAGEID) VALUES (93, 'Checked', 4)" })
@@ -101,12 +101,12 @@ namespace EvlaVia.Tests
         {
             Login("ADMIN");
             // the group is offered by the security window the property form opens
-            Assert.Matches("<option value=\"GR0093\">\\s*Auditors", Get("AddSecurity.aspx?MODE=N&FFID=FD00000931"));
+            Assert.Matches("<option value=\"GR0093\">\\s*Inspectors", Get("AddSecurity.aspx?MODE=N&FFID=FD00000931"));
             const string url = "PropertyForm.aspx?FID=FD00000931";
             string form = Post(url, Get(url), "__EVENTARGUMENT", "Security");
             form = Post(url, form, "__EVENTARGUMENT", "SecuritySelectionChanged##1", "__Page$rdSecurity", "rdSecurity1");
             // what AddSecurity hands back: the group with list, preview, read, new file and new version
-            form = Post(url, form, "__EVENTARGUMENT", "Update_GvSecurity##N##GR0093##Auditors##YYYYYNNNNNNN", "__Page$rdSecurity", "rdSecurity1");
+            form = Post(url, form, "__EVENTARGUMENT", "Update_GvSecurity##N##GR0093##Inspectors##YYYYYNNNNNNN", "__Page$rdSecurity", "rdSecurity1");
             Post(url, form, "__EVENTARGUMENT", "PerformSave##0##0##1##0", "__Page$rdSecurity", "rdSecurity1", "txtName", "Audits", "txtDesc", "");
             // the rights the pages then read (procedure FILEFOLDERRIGHT) for the group's member
             Assert.Equal(1, Right("UR0093", 5));
