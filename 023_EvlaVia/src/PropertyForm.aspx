@@ -219,7 +219,7 @@
     <dx:ASPxGridView ID="gvSection" runat="server" /><br />
     <dx:ASPxButton ID="cmdUpSec" runat="server" Text="Up Sec" AutoPostBack="false" />
     <dx:ASPxButton ID="cmdDownSec" runat="server" Text="Down Sec" AutoPostBack="false" />
-    <dx:ASPxButton ID="cmdAddSection" runat="server" Text="Add Section" AutoPostBack="false" />
+    <dx:ASPxButton ID="cmdAddSection" runat="server" Text="Add Section" AutoPostBack="false" ClientSideEvents-Click="function(){window.open('Section.aspx?MODE=N', 'Section');}" />
     <dx:ASPxButton ID="cmdEditSection" runat="server" Text="Edit Section" AutoPostBack="false" />
     <dx:ASPxButton ID="cmdRemoveSection" runat="server" Text="Remove Section" AutoPostBack="false" />
     <dx:ASPxButton ID="cmdRemAllSec" runat="server" Text="Rem All Sec" AutoPostBack="false" />
