@@ -19,6 +19,12 @@ function Win_Close_Refresh() {
   if (window.opener) window.close();
 }
 function Post(command) { __doPostBack('', command); }
+// the mask chosen in AddMask.aspx: its id goes with the index's hidden values (MASKID), its name is shown
+function MaskChosen(id, name, pattern) {
+  var f = document.querySelector('[name=hfPropID]'), v = JSON.parse(f.value || '{}');
+  v.MASKID = id; f.value = JSON.stringify(v);
+  document.getElementById('txtMask').value = name;
+}
 </script></head>
 <body>
 <form id="form1" runat="server">
@@ -50,7 +56,7 @@ function Post(command) { __doPostBack('', command); }
       </div>
       <div id="divTextMask" runat="server">
         <dx:ASPxLabel ID="lblmask" runat="server" Text="Mask" /> <dx:ASPxTextBox ID="txtMask" runat="server" />
-        <dx:ASPxButton ID="btnSetMask" runat="server" Text="Set mask" AutoPostBack="false" />
+        <dx:ASPxButton ID="btnSetMask" runat="server" Text="Set mask" AutoPostBack="false" ClientSideEvents-Click="function(){window.open('AddMask.aspx?ID=' + (JSON.parse(document.querySelector('[name=hfPropID]').value || '{}').MASKID || '-1'), 'AddMask');}" />
         <dx:ASPxButton ID="btnDelMask" runat="server" Text="Remove mask" AutoPostBack="false" />
       </div>
     </fieldset>
