@@ -14,7 +14,14 @@ namespace DevExpress.Web
         object[] savedColumns;
         /// <summary>The page's handler that hands the grid its data (the grid binds itself only when it has one).</summary>
         public new event EventHandler DataBinding { add { handsData = true; base.DataBinding += value; } remove { base.DataBinding -= value; } }
-        protected override void OnDataBinding(EventArgs e) { boundThisRequest = true; base.OnDataBinding(e); }
+        protected override void OnDataBinding(EventArgs e)
+        {
+            boundThisRequest = true;
+            // a page that binds its grid again on a post-back without making its columns finds the kept ones (as its
+            // handlers' column templates expect them)
+            if (savedColumns != null && Columns.Count == 0) RestoreColumns();
+            base.OnDataBinding(e);
+        }
         protected override void OnPreRender(EventArgs e)
         {
             base.OnPreRender(e);

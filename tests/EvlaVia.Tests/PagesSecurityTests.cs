@@ -125,8 +125,10 @@ namespace EvlaVia.Tests
             string main = Get("Main.aspx");
             main = Post("Main.aspx", main, "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##", "TreeMain", "FD00000931|0");
             // the status menu's item of the flag, for the document chosen in the grid
-            Post("Main.aspx", main, "__EVENTARGUMENT", "FLGDV##93##4##FL00000931", "TreeMain", "FD00000931|0");
+            string marked = Post("Main.aspx", main, "__EVENTARGUMENT", "FLGDV##93##4##FL00000931", "TreeMain", "FD00000931|0");
             Assert.Equal("93", Sql("SELECT FLAGID FROM CONTAINER WHERE FILEID = 'FL00000931'").ToString());
+            // the explorer's grid shows the flag's image at once, and its name when the folder is listed again
+            Assert.Contains("<td data-field=\"FLAGICON\" title=\"\"><img src=\"images/Flags/4.png\"", Regex.Match(marked, "<td data-field=\"NAME\"[^>]*>report.txt</td>.*?</tr>", RegexOptions.Singleline).Value);
             string listing = Post("Main.aspx", Get("Main.aspx"), "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##", "TreeMain", "FD00000931|0");
             string row = Regex.Match(listing, "<td data-field=\"NAME\"[^>]*>report.txt</td>.*?</tr>", RegexOptions.Singleline).Value;
             Assert.Contains("<td data-field=\"FLAGICON\" title=\"Checked\"><img src=\"images/Flags/4.png\"", row);
