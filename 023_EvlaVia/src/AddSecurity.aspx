@@ -9,7 +9,12 @@
 <head runat="server"><title>Security</title><link rel="stylesheet" href="css/site.css" />
 <script type="text/javascript">
 function HideProcessWindow() { }
-function PickRights(list) { if (list.value != '') __doPostBack('', 'Setrights_Group##' + list.value); }
+// the pick is kept in HiddenField1 across the post-back that ticks the group's rights
+function PickRights(list) {
+  if (list.value == '') return;
+  document.getElementById('HiddenField1').value = list.value + '|' + list.options[list.selectedIndex].text.trim();
+  __doPostBack('', 'Setrights_Group##' + list.value);
+}
 function chosen() {
   var edit = new URLSearchParams(location.search).get('MODE') != 'N';
   if (edit) { var id = document.getElementById('hdnUDID').value; return { mode: 'E', id: id, name: id }; }
@@ -18,7 +23,8 @@ function chosen() {
     var o = lists[i] && lists[i].selectedIndex >= 0 ? lists[i].options[lists[i].selectedIndex] : null;
     if (o) return { mode: "N", id: o.value, name: o.text.trim() };
   }
-  return null;
+  var kept = document.getElementById('HiddenField1').value.split('|');
+  return kept[0] != '' ? { mode: 'N', id: kept[0], name: kept[1] } : null;
 }
 function AddRights() {
   var c = chosen();
