@@ -20,7 +20,7 @@ function DeleteRelation() {
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
   <asp:UpdatePanel ID="UPRelation" runat="server" UpdateMode="Conditional"><ContentTemplate>
     <dx:ASPxMenu ID="ToolBarRelation" runat="server"><Items>
-      <dx:MenuItem Name="NewRelation" Text="New relation" NavigateUrl="javascript:document.getElementById('pnlNewRelation').style.display='block';" />
+      <dx:MenuItem Name="NewRelation" Text="New relation" NavigateUrl="javascript:void(document.getElementById('pnlNewRelation').style.display='block');" />
       <dx:MenuItem Name="DeleteRelation" Text="Remove relation" NavigateUrl="javascript:DeleteRelation();" />
     </Items></dx:ASPxMenu>
     <dx:ASPxGridView ID="_GridviewRelation" runat="server" KeyFieldName="FFID" AutoGenerateColumns="false"
