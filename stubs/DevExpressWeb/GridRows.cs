@@ -28,6 +28,7 @@ namespace DevExpress.Web
             foreach (DataRowView v in ((DataTable)kept[0]).DefaultView) rows.Add(v);
             foreach (int i in (int[])kept[1]) Selection.SelectRow(i);
             FocusedRowIndex = (int)kept[2];
+            boundNow = true;   // its rows are here: the post-back does not bind it again (ClientApi.cs)
             CreateTemplates();
         }
     }

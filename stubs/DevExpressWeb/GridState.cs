@@ -22,13 +22,15 @@ namespace DevExpress.Web
             if (savedColumns != null && Columns.Count == 0) RestoreColumns();
             base.OnDataBinding(e);
         }
+        // The grid's overrides in one place: the edit form's command and editing row (Grid.cs), the focused row and the
+        // binding in a post-back (ClientApi.cs), the kept columns (here).
+        protected override void OnInit(EventArgs e) { base.OnInit(e); CustomCallback += EditCommand; TakeFocusedRow(); }
         protected override void OnPreRender(EventArgs e)
         {
+            if (savedColumns != null && !boundThisRequest && handsData && Columns.Count == 0) RestoreColumns();   // unless the page made its columns again itself
+            if (!boundThisRequest) EnsureBound();
             base.OnPreRender(e);
             if (IsEditing) EnsureEditForm();
-            if (savedColumns == null || boundThisRequest || !handsData) return;
-            if (Columns.Count == 0) RestoreColumns();   // unless the page made its columns again itself
-            DataBind();
         }
         protected override object SaveViewState()
         {
