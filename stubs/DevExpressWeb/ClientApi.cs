@@ -28,6 +28,7 @@ namespace DevExpress.Web
             if (boundNow || Page == null || !Page.IsPostBack) return;
             boundNow = true;
             DataBind();
+            LoadPostedCells();
         }
         void TakeFocusedRow()   // at Init (GridState.cs)
         {

@@ -31,5 +31,17 @@ namespace DevExpress.Web
             boundNow = true;   // its rows are here: the post-back does not bind it again (ClientApi.cs)
             CreateTemplates();
         }
+        /// <summary>The row templates' editors made by a binding in the middle of a post-back take the values the browser
+        /// posted for them, as those the grid kept would have.</summary>
+        void LoadPostedCells()
+        {
+            var form = Page.Request.Form;
+            var all = new List<System.Web.UI.Control>(cells.Values);
+            for (int i = 0; i < all.Count; i++) foreach (System.Web.UI.Control c in all[i].Controls) all.Add(c);
+            // a box left unticked posts nothing: the boxes are read only when the grid's editors were posted at all
+            bool posted = all.Any(c => c is System.Web.UI.IPostBackDataHandler && form[c.UniqueID] != null);
+            foreach (var c in all.OfType<System.Web.UI.IPostBackDataHandler>())
+                if (form[((System.Web.UI.Control)c).UniqueID] != null || (posted && c is ASPxCheckBox)) c.LoadPostData(((System.Web.UI.Control)c).UniqueID, form);
+        }
     }
 }
