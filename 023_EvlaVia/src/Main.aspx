@@ -81,7 +81,7 @@
   <dx:ASPxLoadingPanel ID="lpMainGrid" runat="server" />
   <dx:SplitterContentControl ID="SplitterContentControl1" runat="server" />
   <asp:UpdatePanel ID="UPMainPreview" runat="server" UpdateMode="Conditional" OnUnload="UPMainPreview_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-  <dx:ASPxCallbackPanel ID="cbViewer" runat="server" />
+  <dx:ASPxCallbackPanel ID="cbViewer" runat="server" OnCallback="cbpdf_Callback" />
   <dx:ASPxLabel ID="ASPxLabel1" runat="server" />
   <dx:ASPxButton ID="btnFullScreen" runat="server" />
   <dx:ASPxButton ID="btnPreviewPDF" runat="server" />
@@ -99,7 +99,7 @@
   <uc:PDFViewer ID="pdfviewer1" runat="server" />
   <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional" OnUnload="UpdatePanel1_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxButton ID="btnProfile" runat="server" />
-  <dx:ASPxButton ID="btnNotes" runat="server" />
+  <dx:ASPxButton ID="btnNotes" runat="server" Text="Notes" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ ShowNotesPanel(); }" /></dx:ASPxButton>
   <dx:ASPxButton ID="btnTask" runat="server" Text="Tasks" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ var cell = document.querySelector('#GrdMain tr.dxgvFocusedRow td[data-field=PATH]'); window.open('Task_Show_RightPnl.aspx?FID=' + encodeURIComponent(cell ? cell.textContent.split('\\').pop() : ''), 'Tasks'); }" /></dx:ASPxButton>
   <dx:ASPxButton ID="btnPreivew" runat="server" />
   <asp:UpdatePanel ID="UpFooter" runat="server" UpdateMode="Conditional" OnUnload="UpFooter_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
