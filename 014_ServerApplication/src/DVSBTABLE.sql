@@ -1868,3 +1868,13 @@ CREATE TABLE RTNRECORDS (
     CREATEDDATE DATETIME NULL DEFAULT GETDATE()
 )
 GO
+-- Related documents and folders: FID is related to FIDBELONGSTO (023's RelationForm, 009's import of a mail with its
+-- attachments); a relation is listed from both sides.
+CREATE TABLE FILEFOLDERRELATION (
+    FID VARCHAR(10) NOT NULL,
+    FIDBELONGSTO VARCHAR(10) NOT NULL
+)
+GO
+-- An icon's kind (setup stores 'F' file and 'D' folder icons; the web client's icon list and login page read it).
+ALTER TABLE ICONMASTER ADD ICONTYPE CHAR(1) NULL
+GO

@@ -299,6 +299,22 @@ namespace DevExpress.Web
                 writer.RenderEndTag();
             }
         }
+        // The items the page adds one by one (Items.Add, not a bound data source) are kept in the view state, as the
+        // editor keeps them across post-backs; a list given in the markup is made again from it.
+        protected override object SaveViewState()
+        {
+            bool bound = DataSource != null || !string.IsNullOrEmpty(ValueField) || !string.IsNullOrEmpty(TextField);
+            var items = bound ? new object[0] : Items.Select(i => (object)new object[] { i.Text, i.Value is DBNull ? null : i.Value, i.ImageUrl }).ToArray();
+            return new object[] { base.SaveViewState(), items };
+        }
+        protected override void LoadViewState(object state)
+        {
+            var s = state as object[];
+            if (s == null || s.Length != 2 || !(s[1] is object[])) { base.LoadViewState(state); return; }
+            base.LoadViewState(s[0]);
+            if (Items.Count > 0) return;
+            foreach (object[] i in (object[])s[1]) Items.Add(new ListEditItem((string)i[0], i[1], (string)i[2]));
+        }
     }
 
     public class ASPxComboBox : ASPxListEdit
