@@ -40,7 +40,7 @@
   <dx:ASPxButtonEdit ID="btnFolderSearch_1" runat="server" />
   <dx:ASPxButtonEdit ID="btnFolderSearch_2" runat="server" />
   <asp:UpdatePanel ID="UPMainTree" runat="server" UpdateMode="Conditional" OnUnload="UPMainTree_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-  <dxtl:ASPxTreeList ID="TreeMain" runat="server" OnCustomCallback="TreeMain_CustomCallback" OnVirtualModeCreateChildren="TreeMain_VirtualModeCreateChildren" OnVirtualModeNodeCreated="TreeMain_VirtualModeNodeCreated" OnVirtualModeNodeCreating="TreeMain_VirtualModeNodeCreating" OnHtmlDataCellPrepared="TreeMain_HtmlDataCellPrepared" KeyFieldName="ID" ParentFieldName="PARENTID" ClientSideEvents-FocusedNodeChanged="function(s, e) { __doPostBack('', 'FillGrid_EXPLORERMODE##'); }" />
+  <dxtl:ASPxTreeList ID="TreeMain" runat="server" OnCustomCallback="TreeMain_CustomCallback" OnVirtualModeCreateChildren="TreeMain_VirtualModeCreateChildren" OnVirtualModeNodeCreated="TreeMain_VirtualModeNodeCreated" OnVirtualModeNodeCreating="TreeMain_VirtualModeNodeCreating" OnHtmlDataCellPrepared="TreeMain_HtmlDataCellPrepared" KeyFieldName="ID" ParentFieldName="PARENTID" ClientSideEvents-FocusedNodeChanged="function(s, e) { TreeMain_FocusedNodeChanged(); }" />
   <asp:UpdatePanel ID="UPFolderSearch" runat="server" UpdateMode="Conditional" OnUnload="UPFolderSearch_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dxtl:ASPxTreeList ID="FolderSearchTree" runat="server" KeyFieldName="ID" ParentFieldName="PARENTID" />
   <asp:UpdatePanel ID="UPSearchTree" runat="server" UpdateMode="Conditional" OnUnload="UPSearchTree_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
@@ -73,7 +73,7 @@
   <dx:ASPxGridViewExporter ID="gvExporter" runat="server" />
   <dx:ASPxGridView ID="GrdMain" runat="server" OnCustomCallback="GrdMain_CustomCallback" OnHtmlDataCellPrepared="GrdMain_HtmlDataCellPrepared" OnHtmlRowCreated="GrdMain_HtmlRowCreated" OnHtmlRowPrepared="GrdMain_HtmlRowPrepared" OnCustomColumnSort="GrdMain_CustomColumnSort" OnInit="GrdMain_Init" OnDataBinding="GrdMain_DataBinding" />
   <dx:ASPxGridView ID="GrdShare" runat="server" OnHtmlDataCellPrepared="GrdShare_HtmlDataCellPrepared" OnDataBinding="GrdShare_DataBinding" />
-  <dx:ASPxGridView ID="GrdWrkFlowMaster" runat="server" OnCustomCallback="GrdWrkFlowMaster_CustomCallback" OnHtmlDataCellPrepared="GrdWrkFlowMaster_HtmlDataCellPrepared" OnDataBound="GrdWrkFlowMaster_DataBound" OnDataBinding="GrdWrkFlowMaster_DataBinding" />
+  <dx:ASPxGridView ID="GrdWrkFlowMaster" runat="server" KeyFieldName="INSTANCEID" OnCustomCallback="GrdWrkFlowMaster_CustomCallback" OnHtmlDataCellPrepared="GrdWrkFlowMaster_HtmlDataCellPrepared" OnDataBound="GrdWrkFlowMaster_DataBound" OnDataBinding="GrdWrkFlowMaster_DataBinding" />
   <div id="wfFrame" runat="server"></div>
   <dxs:ASPxScheduler ID="SchCalendar" runat="server" />
   <asp:HiddenField ID="hdnAppMode" runat="server" />
@@ -107,7 +107,7 @@
   <dx:ASPxLabel ID="stbarUser" runat="server" />
   <dx:ASPxCallbackPanel ID="cbPnlMenu" runat="server" />
   <dx:ASPxPopupMenu ID="ContextMenuMainGrid" runat="server"><Items><dx:MenuItem Name="DocumentStatus" Text="Status"><Items><dx:MenuItem Name="Clear Status" Text="Clear Status" /></Items></dx:MenuItem><dx:MenuItem Name="EmailTemplate" Text="Email template" /></Items></dx:ASPxPopupMenu>
-  <dx:ASPxPopupMenu ID="ContextMenuWFGrid" runat="server" />
+  <dx:ASPxPopupMenu ID="ContextMenuWFGrid" runat="server" ClientSideEvents-ItemClick="function(s, e) { ContextMenuWFGrid_ItemClick(e.item.name); }"><Items><dx:MenuItem Name="Next Action" Text="Next action" /><dx:MenuItem Name="DELEGATE" Text="Delegate" /><dx:MenuItem Name="WFDocsList" Text="Documents" /><dx:MenuItem Name="Workflow History" Text="History" /><dx:MenuItem Name="Cancel Workflow" Text="Cancel workflow" /><dx:MenuItem Name="TAKEOWNERSHIP" Text="Take ownership" /><dx:MenuItem Name="Priority" Text="Priority" /></Items></dx:ASPxPopupMenu>
   <dx:ASPxPopupMenu ID="MnuWFAttachement" runat="server" />
   <dx:ASPxPopupMenu ID="ContextMenuShareLink" runat="server" />
   <asp:UpdatePanel ID="uptMenuGrid" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
