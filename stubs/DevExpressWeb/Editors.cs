@@ -425,7 +425,7 @@ namespace DevExpress.Web
     }
     public class TokenCollection : List<string> { }
 
-    public class ASPxDropDownEdit : ASPxTextBoxBase { public object KeyValue { get; set; } }
+    public partial class ASPxDropDownEdit : ASPxTextBoxBase { public object KeyValue { get; set; } }
 
     public class ASPxCheckBox : ASPxEdit
     {
