@@ -1,0 +1,42 @@
+<%@ Page Language="C#" MasterPageFile="eFormMain1.Master" AutoEventWireup="true" Inherits="EvlaVia.eForms.ReportDesigner" %>
+<%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
+<%-- An e-form report's design: name, description, columns (grdReportColumns), filters (idGridAutoFilter). Needs the WEBEFORM_* procedures, absent from the database scripts. --%>
+<asp:Content ID="Content1" ContentPlaceHolderID="head" runat="server"></asp:Content>
+<asp:Content ID="Content2" ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
+  <asp:Localize ID="Localize1" runat="server" />
+  <asp:Localize ID="Localize2" runat="server" />
+  <asp:Localize ID="Localize3" runat="server" />
+  <asp:Localize ID="Localize4" runat="server" />
+  <asp:Localize ID="Localize8" runat="server" />
+  <asp:Localize ID="Localize7" runat="server" />
+  <asp:Localize ID="Localize11" runat="server" />
+  <input type="text" id="idGenRpt_Name" runat="server" />
+  <asp:Localize ID="Localize12" runat="server" />
+  <textarea id="idGenRptDesc" runat="server"></textarea>
+  <asp:UpdatePanel ID="idGenPanel_Save" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <asp:Localize ID="Localize23" runat="server" />
+  <asp:Localize ID="Localize24" runat="server" />
+  <asp:Localize ID="Localize5" runat="server" />
+  <asp:Localize ID="Localize6" runat="server" />
+  <asp:UpdatePanel ID="pnlgrdReport" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxGridView ID="grdReportColumns" runat="server" OnDataBinding="grdReportColumns_DataBinding" />
+  <asp:Localize ID="Localize9" runat="server" />
+  <asp:Localize ID="Localize10" runat="server" />
+  <asp:Localize ID="Localize92" runat="server" />
+  <asp:Localize ID="Localize183" runat="server" />
+  <div id="idRulesDIV" runat="server"></div>
+  <div id="idCustomFilter" runat="server"></div>
+  <asp:UpdatePanel ID="pnlAutoFilters" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <dx:ASPxGridView ID="idGridAutoFilter" runat="server" OnDataBinding="idGridAutoFilter_DataBinding" OnHtmlRowCreated="idGridAutoFilter_HtmlRowCreated" />
+  <asp:UpdatePanel ID="idUpFieldsRules" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <asp:Localize ID="Localize180" runat="server" />
+  <asp:Localize ID="Localize95" runat="server" />
+  <asp:UpdatePanel ID="upPnlShare" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <asp:Localize ID="Localize82" runat="server" />
+  <asp:Localize ID="Localize83" runat="server" />
+  <asp:Localize ID="Localize84" runat="server" />
+  <asp:Localize ID="Localize85" runat="server" />
+  <asp:Localize ID="Localize86" runat="server" />
+  <div id="divQRCode" runat="server"></div>
+  <asp:Localize ID="Localize87" runat="server" />
+</asp:Content>
