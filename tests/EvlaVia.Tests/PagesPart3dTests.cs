@@ -1,0 +1,88 @@
+using System.Collections.Generic;
+using System.Net;
+using System.Net.Http;
+using System.Text;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>The explorer's workflow list chosen in the tree; a user's signature saved; a signing in the signature log.</summary>
+    [Collection("site")]
+    public class PagesPart3dTests
+    {
+        readonly SiteFixture site;
+        readonly HttpClient http;
+        public PagesPart3dTests(SiteFixture site)
+        {
+            this.site = site;
+            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer(), AllowAutoRedirect = false }) { Timeout = System.TimeSpan.FromMinutes(5) };
+            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
+        }
+
+        object Sql(string sql)
+        {
+            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
+            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
+            {
+                c.Open();
+                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
+            }
+        }
+
+        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
+        string Get(string page) { return http.GetStringAsync(site.Url + page).Result; }
+        string Post(string page, string html, Dictionary<string, string> values)
+        {
+            foreach (Match m in Regex.Matches(html, "<input type=\"hidden\" id=\"[^\"]*\" name=\"([^\"]*)\" value=\"([^\"]*)\""))
+                if (!values.ContainsKey(m.Groups[1].Value)) values[m.Groups[1].Value] = WebUtility.HtmlDecode(m.Groups[2].Value);
+            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
+            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
+            return WebUtility.HtmlDecode(http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result);
+        }
+        string Login()
+        {
+            string page0 = Get("Default.aspx");
+            Post("Default.aspx", page0, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
+            return Get("Main.aspx");
+        }
+
+        [Fact]
+        public void AWorkflowListChosenInTheTreeFillsTheWorkflowGrid()
+        {
+            string main = Login();
+            Sql("UPDATE USERMASTER SET FULLNAME = 'Site Administrator' WHERE USERID = 'UR0001'");
+            Sql("INSERT INTO WFMASTER (WFID, WFNAME, WFDESC, CREATEDBY, MANAGERS, WATCHERS) VALUES ('WF00000961', 'Check WF00000961', '', 'UR0001', 'UR0001', '')");
+            Sql("INSERT INTO WFSTEPS (STEPID, WFID, ORDERNO, STEPNAME, STEPINSTRUCTIONS, PARTICIPANTS, DUEBY, REFDOCIDS) VALUES ('ST00000961', 'WF00000961', 1, 'Sign the offer', 'Check the offer', 'UR0001', 2, '')");
+            string page = "WFInitiate.aspx?WFID=WF00000961&DOCID=FL00000001";
+            string form = Get(page);   // the due date as the form shows it, as a browser posts it
+            string due = WebUtility.HtmlDecode(Regex.Match(Regex.Match(form, "<input[^>]*name=\"dtDueDate\"[^>]*>").Value, "value=\"([^\"]*)\"").Groups[1].Value);
+            Assert.NotEqual("", due);
+            Assert.Contains("parent.update_cabinet();", Post(page, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "COMMIT" }, { "txtComments", "Please sign" }, { "dtDueDate", due } }));
+            string instance = Sql("SELECT INSTANCEID FROM WFINSTANCEMASTER WHERE WFID = 'WF00000961'").ToString();
+            Assert.Contains("TreeMain_FocusedNodeChanged()", main);   // the tree's choice goes through the explorer's script
+            // the post-back that script sends for a workflow list
+            string list = Post("Main.aspx", main, new Dictionary<string, string> { { "__EVENTARGUMENT", "FillGrid##" }, { "TreeMain", "WFLOWATM|WORKFLOW" } });
+            Assert.Contains("data-key=\"" + instance + "\"", list);
+            Assert.Contains("Sign the offer", list);
+            Assert.Contains("data-item-name=\"DELEGATE\"", list);
+        }
+
+        [Fact]
+        public void AUsersSignatureIsSavedAndASigningIsShownInTheLog()
+        {
+            Login();
+            string body = "{\"strparam\":\"Ann Signer\u2660Acme\u2660Manager\u2660ann@example.org\u26600\u2660Arial\u266012\u2660\u2660AS\u2660\u2660UR0001\",\"images\":\"data:image/png;base64,AQID\u2660data:image/png;base64,BAUG\u2660AQID\u2660BAUG\"}";
+            string answer = http.PostAsync(site.Url + "Main.aspx/SaveSignaturetoDB", new StringContent(body, Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Result;
+            Assert.Matches("SG\\d{8}\u2660SG\\d{8}", Regex.Unescape(answer));
+            Assert.Equal("Ann Signer", Sql("SELECT NAME FROM SIGNATURE WHERE USERID = 'UR0001' AND USEDFOR = 'WEB_SIGN'"));
+            Assert.Equal("AS", Sql("SELECT SIGN_TEXT FROM SIGNATURE WHERE USERID = 'UR0001' AND USEDFOR = 'WEB_INITIAL'"));
+
+            Sql("EXEC ADDSIGNATURELOG @USERID = 'UR0001', @FILEID = 'FL00000001', @CERTIFY = -1, @REASON = 'approved', @CRID = 'CR0001'");
+            string log = Get("SignatureLog.aspx");
+            string shown = Post("SignatureLog.aspx", log, new Dictionary<string, string> { { "__EVENTARGUMENT", "FillData" } });
+            Assert.Contains("offer.txt", shown);
+            Assert.Contains("ADMIN", shown);
+        }
+    }
+}
