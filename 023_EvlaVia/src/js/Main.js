@@ -19,9 +19,10 @@ function TreeMain_FocusedNodeChanged() {
   var key = (field('TreeMain_FK').value || '').split('|')[0];
   __doPostBack('', /^WF|^MWSL-/.test(key) ? 'FillGrid##' : 'FillGrid_EXPLORERMODE##');
 }
-// the workflow grid's context menu acts on its focused row (the instance): the pages open in WFProcessWindow
+// the workflow grid's context menu acts on its focused row (the instance; a row clicked is focused by the grid's
+// post-back): the pages open in WFProcessWindow
 function ContextMenuWFGrid_ItemClick(name) {
-  var g = window.GrdWrkFlowMaster, id = g ? g.GetRowKey(g.GetFocusedRowIndex()) : null;
+  var row = document.querySelector('#GrdWrkFlowMaster tr.dxgvFocusedRow, #GrdWrkFlowMaster tr.dxFocused'), id = row ? row.getAttribute('data-key') : null;
   if (!id) return;
   var tree = (field('TreeMain_FK').value || '').split('|')[0], url = null;
   if (name == 'Next Action') url = 'WFProcess.aspx?WFID=' + id + '&TREETAG=' + tree;
