@@ -253,7 +253,7 @@ namespace DevExpress.Web
             }
             if (src != null) foreach (object o in src) rows.Add(o);
             if (Columns.Count == 0 && AutoGenerateColumns && src is DataView dv)
-                foreach (DataColumn c in dv.Table.Columns) Columns.Add(new GridViewDataTextColumn(c.ColumnName));
+                foreach (DataColumn c in dv.Table.Columns) Columns.Add(c.DataType == typeof(DateTime) ? (GridViewColumn)new GridViewDataDateColumn(c.ColumnName) : new GridViewDataTextColumn(c.ColumnName));   // a date field gets a date column
             SortRows();
             CreateTemplates();
             DataBound?.Invoke(this, EventArgs.Empty);
