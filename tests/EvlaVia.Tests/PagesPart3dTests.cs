@@ -84,5 +84,42 @@ namespace EvlaVia.Tests
             Assert.Contains("offer.txt", shown);
             Assert.Contains("ADMIN", shown);
         }
+
+        string SaveSignature(string user, string name, string signId, string initialsId)
+        {
+            string body = "{\"strparam\":\"" + name + "\u2660Acme\u2660Clerk\u2660c@example.org\u26600\u2660Arial\u266012\u2660" + signId + "\u2660CL\u2660" + initialsId + "\u2660" + user + "\",\"images\":\"data:image/png;base64,AQID\u2660data:image/png;base64,BAUG\u2660AQID\u2660BAUG\"}";
+            string answer = http.PostAsync(site.Url + "Main.aspx/SaveSignaturetoDB", new StringContent(body, Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Result;
+            return Regex.Match(Regex.Unescape(answer), "SG\\d{8}\u2660SG\\d{8}").Value;
+        }
+
+        [Fact]
+        public void ASignatureSavedAgainWithItsIdsReplacesTheUsersSignature()
+        {
+            Login();
+            string[] ids = SaveSignature("UR0002", "Carl Clerk", "", "").Split('\u2660');
+            Assert.Equal(2, ids.Length);
+            Assert.Equal(ids[0] + "\u2660" + ids[1], SaveSignature("UR0002", "Carl C. Clerk", ids[0], ids[1]));
+            Assert.Equal("2", Sql("SELECT COUNT(*) FROM SIGNATURE WHERE USERID = 'UR0002'").ToString());
+            Assert.Equal("Carl C. Clerk", Sql("SELECT NAME FROM SIGNATURE WHERE SIGNID = '" + ids[0] + "'"));
+        }
+
+        static int Rows(string html) { return Regex.Matches(html, "data-field=\"FILEFOLDERNAME\"").Count; }
+
+        [Fact]
+        public void TheSignatureLogKeepsToItsDatesAndRefusesAFromDateAfterTheToDate()
+        {
+            Login();
+            Sql("EXEC ADDSIGNATURELOG @USERID = 'UR0001', @FILEID = 'FL00000001', @CERTIFY = -1, @REASON = 'long ago', @CRID = 'CR0001'");
+            Sql("UPDATE SIGNATURE_LOG SET SIGN_TIME = '2001-01-02 10:00' WHERE REASON = 'long ago'");
+            Sql("EXEC ADDSIGNATURELOG @USERID = 'UR0001', @FILEID = 'FL00000001', @CERTIFY = -1, @REASON = 'today', @CRID = 'CR0001'");
+            string today = System.DateTime.Today.ToString("yyyy-MM-dd"), tomorrow = System.DateTime.Today.AddDays(1).ToString("yyyy-MM-dd");
+            int all = Rows(Post("SignatureLog.aspx", Get("SignatureLog.aspx"), new Dictionary<string, string> { { "__EVENTARGUMENT", "FillData" } }));
+            int onlyToday = Rows(Post("SignatureLog.aspx", Get("SignatureLog.aspx"), new Dictionary<string, string> { { "__EVENTARGUMENT", "FillData" }, { "chkDate", "chkDate" }, { "dtFromDate", today }, { "dtToDate", today } }));
+            Assert.True(onlyToday >= 1);
+            Assert.Equal(all - 1, onlyToday);
+            string refused = Post("SignatureLog.aspx", Get("SignatureLog.aspx"), new Dictionary<string, string> { { "__EVENTARGUMENT", "FillData" }, { "chkDate", "chkDate" }, { "dtFromDate", tomorrow }, { "dtToDate", today } });
+            Assert.Contains("The From date must not be later than the To date.", refused);
+            Assert.Equal(0, Rows(refused));
+        }
     }
 }
