@@ -14,10 +14,10 @@ function RefreshTreeFromProperty() { __doPostBack('', 'FillGrid_EXPLORERMODE##')
 function AddImage(row) { }
 function RemoveImage(row) { }
 // the tree's focused node: its key is the first of the path the tree posts (TreeMain_FK); the workflow lists
-// (WFLOW...) and the link lists (MWSL-...) are filled by "FillGrid##", the folders by the explorer's refresh
+// (WFLOW...) are filled by "FillGrid##", the other nodes by the explorer's refresh
 function TreeMain_FocusedNodeChanged() {
   var key = (field('TreeMain_FK').value || '').split('|')[0];
-  __doPostBack('', /^WF|^MWSL-/.test(key) ? 'FillGrid##' : 'FillGrid_EXPLORERMODE##');
+  __doPostBack('', /^WF/.test(key) ? 'FillGrid##' : 'FillGrid_EXPLORERMODE##');
 }
 // the workflow grid's context menu acts on its focused row (the instance; a row clicked is focused by the grid's
 // post-back): the pages open in WFProcessWindow
