@@ -61,6 +61,8 @@ namespace EvlaVia.Tests
             Assert.Contains("parent.update_cabinet();", Post(page, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "COMMIT" }, { "txtComments", "Please sign" }, { "dtDueDate", due } }));
             string instance = Sql("SELECT INSTANCEID FROM WFINSTANCEMASTER WHERE WFID = 'WF00000961'").ToString();
             Assert.Contains("TreeMain_FocusedNodeChanged()", main);   // the tree's choice goes through the explorer's script
+            // steps started by other tests without the form's due date (a browser always posts it) get one, as the list shows it
+            Sql("UPDATE WFINSTANCEDETAILS SET DUEDATE = GETDATE() WHERE DUEDATE IS NULL");
             // the post-back that script sends for a workflow list
             string list = Post("Main.aspx", main, new Dictionary<string, string> { { "__EVENTARGUMENT", "FillGrid##" }, { "TreeMain", "WFLOWATM|WORKFLOW" } });
             Assert.Contains("data-key=\"" + instance + "\"", list);
