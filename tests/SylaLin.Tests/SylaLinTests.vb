@@ -80,7 +80,7 @@ Public Class SylaLinTests
         DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
         JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
         Dim nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
-        Dim before As String = Nothing, negated As String = Nothing, colours As New List(Of String)
+        Dim before As String = Nothing, negated As String = Nothing, colours As New List(Of String), thumbCyan As Boolean
         Using b As New Boxes
             b.On(Of frmdialogscan)(Sub(d) CType(GetType(frmdialogscan).GetProperty("btnScanMore", nf).GetValue(d), DevExpress.XtraEditors.SimpleButton).PerformClick())
             b.On(Of frmgdpict_scanner)(Sub(f)
@@ -96,9 +96,14 @@ Public Class SylaLinTests
                                            before = CStr(page("FILENAME"))
                                            ' the user ticks the page in the thumbnails
                                            Dim viewer = CType(GetType(frmgdpict_scanner).GetProperty("sylaLin", nf).GetValue(f), DVImageViewer.DVViewer)
-                                           CType(GetType(DVImageViewer.DVViewer).GetProperty("mainGallery", nf).GetValue(viewer), DevExpress.XtraBars.Ribbon.GalleryControl).Gallery.Groups(0).Items(0).Checked = True
+                                           Dim thumb = CType(GetType(DVImageViewer.DVViewer).GetProperty("mainGallery", nf).GetValue(viewer), DevExpress.XtraBars.Ribbon.GalleryControl).Gallery.Groups(0).Items(0)
+                                           thumb.Checked = True
                                            item("tbtnNegate").PerformClick()
                                            negated = CStr(page("FILENAME"))
+                                           ' the page's thumbnail is redrawn from the edited file: the red square shows cyan
+                                           Using t As New Drawing.Bitmap(thumb.Image)
+                                               thumbCyan = Enumerable.Range(0, t.Width * t.Height).Select(Function(k) t.GetPixel(k Mod t.Width, k \ t.Width)).Any(Function(c) c.R < 80 AndAlso c.G > 180 AndAlso c.B > 180)
+                                           End Using
                                            Dim square = Function() As Drawing.Color
                                                             Using bmp As New Drawing.Bitmap(New MemoryStream(File.ReadAllBytes(CStr(page("FILENAME")).Replace("\", "/"))))
                                                                 Return bmp.GetPixel(170, 220)
@@ -118,6 +123,7 @@ Public Class SylaLinTests
         Assert.NotEqual(before, negated)
         ' red turned cyan, then a shade of grey, then black or white
         Assert.Equal({"ff00ffff", "grey shade", "grey black or white"}, colours.ToArray)
+        Assert.True(thumbCyan)
     End Sub
 
     ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page. The
@@ -170,6 +176,51 @@ Public Class SylaLinTests
         ' the station's batch is emptied and the next batch can be scanned
         Assert.Equal(0, left)
         Assert.True(again)
+    End Sub
+
+    ' The delete commands of the thumbnails: the page ticked goes from its document, then the document selected goes
+    ' with its pages; the batch keeps the rest.
+    <Fact>
+    Public Sub TheDeleteCommandsTakeTheTickedPageAndTheSelectedDocumentOutOfTheBatch()
+        ScannerFolder(4)
+        DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
+        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
+        Dim nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+        Dim steps As New List(Of String), messages As List(Of String), shown As Integer
+        Using b As New Boxes
+            b.On(Of frmdialogscan)(Sub(d) CType(GetType(frmdialogscan).GetProperty("btnScanMore", nf).GetValue(d), DevExpress.XtraEditors.SimpleButton).PerformClick())
+            b.On(Of frmgdpict_scanner)(Sub(f)
+                                           Dim item = Function(n As String) CType(GetType(frmgdpict_scanner).GetProperty(n, nf).GetValue(f), DevExpress.XtraBars.BarItem)
+                                           Dim prof = CType(GetType(frmgdpict_scanner).GetProperty("PropProfSim", nf).GetValue(f), ProfileProperty.ProfileProperty)
+                                           CType(GetType(ProfileProperty.ProfileProperty).GetProperty("lkpProfile", nf).GetValue(prof), DevExpress.XtraEditors.LookUpEdit).EditValue = "PF0001"
+                                           CType(GetType(frmgdpict_scanner).GetProperty("btnScan", nf).GetValue(f), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                                           For i As Integer = 1 To 50
+                                               Application.DoEvents()
+                                               Threading.Thread.Sleep(100)
+                                           Next
+                                           Dim ds = CType(GetType(frmgdpict_scanner).GetProperty("dsscan", nf).GetValue(f), DataSet)
+                                           Dim viewer = CType(GetType(frmgdpict_scanner).GetProperty("sylaLin", nf).GetValue(f), DVImageViewer.DVViewer)
+                                           Dim gallery = CType(GetType(DVImageViewer.DVViewer).GetProperty("mainGallery", nf).GetValue(viewer), DevExpress.XtraBars.Ribbon.GalleryControl).Gallery
+                                           Dim state = Sub() steps.Add(String.Join(",", ds.Tables("MASTER").Select("", "ORDERID").Select(Function(r) ds.Tables("CHILD").Select("DOCID=" & CStr(r("DOCID"))).Length)) & " shown " & String.Join(",", gallery.Groups.Cast(Of DevExpress.XtraBars.Ribbon.GalleryItemGroup).Select(Function(g) g.Items.Count)))
+                                           state()
+                                           ' the user ticks the second document's first page and deletes it
+                                           Dim page = CType(gallery.Groups(1).Items(0).Tag, DVImageViewer.DVViewer.PageDetails)
+                                           viewer.SetPageFocus(page.DocId, page.PageId)
+                                           shown = b.Texts.Count
+                                           item("tbtnDelPg").PerformClick()
+                                           state()
+                                           ' then selects the first document and deletes it
+                                           viewer.SetDocumentFocus(CInt(ds.Tables("MASTER").Select("", "ORDERID")(0)("DOCID")))
+                                           item("tbtnDeleteDoc").PerformClick()
+                                           state()
+                                           f.Close()
+                                       End Sub)
+            MainModule.Main()
+            messages = b.Texts.Skip(shown).ToList
+        End Using
+        Environment.SetEnvironmentVariable("DVSB_SCANNER_DIR", Nothing)
+        Assert.Equal({"1,2 shown 1,2", "1,1 shown 1,1", "1 shown 1"}, steps.ToArray)
+        Assert.Empty(messages)
     End Sub
 
     ' A new scan job made in the scan-job dialog (copied from the feeder job, switched to the flatbed) is saved and
