@@ -121,7 +121,7 @@ namespace EvlaVia.Tests
             Assert.Equal(all - 1, onlyToday);
             string refused = Post("SignatureLog.aspx", Get("SignatureLog.aspx"), new Dictionary<string, string> { { "__EVENTARGUMENT", "FillData" }, { "chkDate", "chkDate" }, { "dtFromDate", tomorrow }, { "dtToDate", today } });
             Assert.Contains("The From date must not be later than the To date.", refused);
-            Assert.Equal(0, Rows(refused));
+            Assert.Matches("<input[^>]*value=\"" + today + "\"[^>]*name=\"dtFromDate\"|<input[^>]*name=\"dtFromDate\"[^>]*value=\"" + today + "\"", refused);   // set back to today
         }
     }
 }
