@@ -1878,3 +1878,29 @@ GO
 -- An icon's kind (setup stores 'F' file and 'D' folder icons; the web client's icon list and login page read it).
 ALTER TABLE ICONMASTER ADD ICONTYPE CHAR(1) NULL
 GO
+-- A user's signatures for the web client's signing (023 Main.SaveSignaturetoDB through ADDSIGNATURE; read by Main's
+-- GetUserData, WFPwdMsg and the REST API's workflow): one row a kind (USEDFOR WEB_SIGN or WEB_INITIAL), its drawn or
+-- typed image (IMAGEFILE), text and font, the signer's name, designation, company and e-mail, and the finished
+-- image (FINALIMAGE) put on documents.
+CREATE TABLE SIGNATURE (
+    SIGNID NVARCHAR(10) NOT NULL PRIMARY KEY,
+    USERID CHAR(6) NOT NULL,
+    SIGNNAME NVARCHAR(50) NULL,
+    IMAGE_OR_TEXT BIT NOT NULL DEFAULT 0,
+    TIMESTAMP BIT NOT NULL DEFAULT 0,
+    TIMESTAMP_FORMAT NVARCHAR(30) NULL,
+    IMAGEFILE VARBINARY(MAX) NULL,
+    SIGN_TEXT NVARCHAR(MAX) NULL,
+    FONT NVARCHAR(255) NULL,
+    USEDFOR NVARCHAR(20) NULL,
+    DESIGNATION NVARCHAR(255) NULL,
+    SIGN_VISIBLE BIT NOT NULL DEFAULT 1,
+    COMPANYNAME NVARCHAR(255) NULL,
+    CUSTOMTEXT NVARCHAR(MAX) NULL,
+    NAME NVARCHAR(255) NULL,
+    CONTACTINFO NVARCHAR(255) NULL,
+    DEFAULTSIGN BIT NOT NULL DEFAULT 0,
+    EMAILID NVARCHAR(255) NULL,
+    FINALIMAGE VARBINARY(MAX) NULL
+)
+GO
