@@ -1,7 +1,8 @@
-// Stand-in for DevExpress's list editors (continued): the items are kept in the view state, so that a list a page fills
-// only on the first load (!IsPostBack) still shows its items after a post-back and its chosen value still has its
-// item's text (Text, SelectedItem). The kept items stand beside Items, which holds only what the page (or the markup)
-// put in it in this request: once the page fills or clears the list again, the kept items are left out.
+// Stand-in for DevExpress's list editors (continued): a list bound to a data source on the first load only
+// (!IsPostBack) keeps its items in the view state too (Editors.cs keeps those the page adds one by one), so that after a
+// post-back it still shows them and its chosen value still has its item's text (Text, SelectedItem). These kept items
+// stand beside Items, which holds only what the markup or the page put in it in this request (a page that branches on
+// an empty list or binds it again works as before): once the page fills or clears the list again, they are left out.
 using System.Collections.Generic;
 using System.Linq;
 
@@ -20,19 +21,13 @@ namespace DevExpress.Web
         /// <summary>The items the list shows: its own, else those kept from the request before.</summary>
         IEnumerable<ListEditItem> ShownItems { get { return Items.Count > 0 || Items.Touched || kept == null ? (IEnumerable<ListEditItem>)Items : kept; } }
         internal ListEditItem KeptItem() { return ShownItems == Items ? null : kept.FirstOrDefault(i => System.Convert.ToString(i.Value) == System.Convert.ToString(Value)); }
-        protected override object SaveViewState()
+        /// <summary>The bound items (or those kept before and still shown), for the view state.</summary>
+        object[] SaveKept(bool bound)
         {
-            var items = new List<object>();
-            foreach (var i in ShownItems) items.Add(new object[] { i.Text, i.Value, i.ImageUrl });
-            if (ShownItems.Any(i => i.Value != null && !i.Value.GetType().IsSerializable)) items.Clear();   // only items the view state can hold
-            return new object[] { base.SaveViewState(), items.ToArray() };
+            if (!bound && ShownItems == Items) return new object[0];
+            var items = ShownItems.Select(i => (object)new object[] { i.Text, i.Value is System.DBNull ? null : i.Value, i.ImageUrl }).ToArray();
+            return ShownItems.Any(i => i.Value != null && !i.Value.GetType().IsSerializable) ? new object[0] : items;   // only items the view state can hold
         }
-        protected override void LoadViewState(object state)
-        {
-            var s = state as object[];
-            if (s == null || s.Length != 2 || !(s[1] is object[])) { base.LoadViewState(state); return; }
-            base.LoadViewState(s[0]);
-            if (((object[])s[1]).Length > 0) kept = ((object[])s[1]).Cast<object[]>().Select(i => new ListEditItem((string)i[0], i[1], (string)i[2])).ToArray();
-        }
+        void LoadKept(object[] items) { if (items.Length > 0) kept = items.Cast<object[]>().Select(i => new ListEditItem((string)i[0], i[1], (string)i[2])).ToArray(); }
     }
 }

@@ -102,7 +102,9 @@ namespace EvlaVia.Tests
             Assert.True(row.Success);
             string selected = Post("RecycleBin.aspx", bin, new Dictionary<string, string> { { "__EVENTTARGET", row.Groups[1].Value }, { "__EVENTARGUMENT", row.Groups[2].Value } });
             Assert.Equal("Y", Scalar("SELECT FILEDELETEFLAG FROM CONTAINER WHERE FILEID = '" + doc + "'"));
-            string restored = Post("RecycleBin.aspx", selected, new Dictionary<string, string> { { "__EVENTTARGET", "callbackProfile" }, { "__EVENTARGUMENT", "Restore" } });
+            // the browser posts the grid's focused row with it (the client grid's field)
+            string restored = Post("RecycleBin.aspx", selected, new Dictionary<string, string> { { "__EVENTTARGET", "callbackProfile" }, { "__EVENTARGUMENT", "Restore" },
+                { row.Groups[1].Value + "$FocusedRow", row.Groups[2].Value.Substring(7) } });
             Assert.Equal("N", Scalar("SELECT FILEDELETEFLAG FROM CONTAINER WHERE FILEID = '" + doc + "'"));
             Assert.DoesNotContain("data-key=\"" + doc + "\"", restored);
         }
