@@ -1904,3 +1904,10 @@ CREATE TABLE SIGNATURE (
     FINALIMAGE VARBINARY(MAX) NULL
 )
 GO
+-- 023 EvlaVia: the counters procedure GETMAXNO hands out (e.g. WEBEFORMINSTANCEID, the e-forms' instance numbers):
+-- the last number given of each.
+CREATE TABLE MAXNUMBER (
+    TABLENAME VARCHAR(50) NOT NULL PRIMARY KEY,
+    LASTNO BIGINT NOT NULL DEFAULT 0
+)
+GO
