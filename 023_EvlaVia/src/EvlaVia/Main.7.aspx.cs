@@ -159,8 +159,8 @@ namespace EvlaVia
                    objDB = new clsSQLDBOperation(Common.GetConnStr());
                    objDB.OpenConnection();
                    DataTable dtUser = objDB.cmdDataTable(@"
-                        SELECT  WFID.PARTICIPANTS PARTICIPATEDBY,DBO.WF_GETUSERNAMELIST(WFID.PARTICIPANTS)PARTICIPANTS 
-                        FROM WFINSTANCEMASTER WFIM INNER JOIN WFINSTANCEDDETAILS WFID ON WFIM.INSTANCEID=WFID.INSTANCEID  AND WFIM.PROCESSID=WFID.PROCESSID                                        
+                        SELECT  ISNULL(NULLIF(WFID.DELEGATEDTO,''),WFID.NEXTPARTICIPANT) PARTICIPATEDBY,DBO.GETNAMELIST(ISNULL(NULLIF(WFID.DELEGATEDTO,''),WFID.NEXTPARTICIPANT))PARTICIPANTS 
+                        FROM WFINSTANCEMASTER WFIM INNER JOIN WFINSTANCEDETAILS WFID ON WFIM.INSTANCEID=WFID.INSTANCEID  AND WFIM.PROCESSID=WFID.PROCESSID                                        
                         WHERE WFIM.INSTANCEID=" + Convert.ToInt64(InstanceID));
                    if (dtUser.Rows.Count > 0)
                    {
