@@ -125,8 +125,18 @@
   <dx:ASPxCheckBox ID="chkAlert_WFCancel" runat="server" />
   <dx:ASPxCheckBox ID="chkAlert_Inherit" runat="server" />
   <dx:ASPxLabel ID="lblSecSelection" runat="server" />
-  <dx:ASPxRadioButtonList ID="rdSections" runat="server" />
-  <dx:ASPxGridView ID="gvSection" runat="server" OnHtmlRowCreated="gvSection_HtmlRowCreated" OnHtmlDataCellPrepared="gvSection_HtmlDataCellPrepared" />
+  <dx:ASPxRadioButtonList ID="rdSections" runat="server" Value="0"><Items>
+    <dx:ListEditItem Text="Files in the cabinet" Value="0" /><dx:ListEditItem Text="Files in its folders" Value="1" />
+  </Items></dx:ASPxRadioButtonList>
+  <dx:ASPxGridView ID="gvSection" runat="server" OnHtmlRowCreated="gvSection_HtmlRowCreated" OnHtmlDataCellPrepared="gvSection_HtmlDataCellPrepared">
+    <Columns>
+      <dx:GridViewDataTextColumn FieldName="SECTIONNAME" Caption="Section" /><dx:GridViewDataTextColumn FieldName="SECDESCRIPTION" Caption="Description" />
+      <dx:GridViewDataTextColumn FieldName="COLORNO" Caption="Colour" />
+      <dx:GridViewDataColumn FieldName="DEFAULTSECTION" Caption="Default"><DataItemTemplate>
+        <dx:ASPxCheckBox ID="chkDefault" runat="server" Checked='<%# Eval("DEFAULTSECTION") is bool && (bool)Eval("DEFAULTSECTION") %>' />
+      </DataItemTemplate></dx:GridViewDataColumn>
+    </Columns>
+  </dx:ASPxGridView>
   <dx:ASPxButton ID="cmdUpSec" runat="server" OnClick="cmdUpSec_Click" />
   <dx:ASPxButton ID="cmdDownSec" runat="server" OnClick="cmdDownSec_Click" />
   <dx:ASPxButton ID="cmdAddSection" runat="server" />
