@@ -1911,3 +1911,12 @@ CREATE TABLE MAXNUMBER (
     LASTNO BIGINT NOT NULL DEFAULT 0
 )
 GO
+-- 023 EvlaVia (NewFolder, the REST API): the grid columns (indexes in order) a folder made from template item FOLDERID
+-- takes, as FOLDERSETTING holds them for a folder.
+CREATE TABLE FOLDERTEMPLATESETTING (
+    FOLDERID VARCHAR(10) NOT NULL,
+    PROPERTYID VARCHAR(6) NOT NULL,
+    ORDERID INT NULL,
+    USERID CHAR(6) NULL
+)
+GO

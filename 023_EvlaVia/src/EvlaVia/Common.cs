@@ -471,7 +471,7 @@ namespace EvlaVia
         {
             using (var db = Open())
             {
-                DataTable dt = Table(db, "SELECT TEMPLATEID, TEMPLATENAME FROM FOLDERTEMPLATE ORDER BY TEMPLATENAME");
+                DataTable dt = Table(db, "SELECT TEMPLATEID, TEMPLATENAME FROM FOLDERTEMPLATEMASTER ORDER BY TEMPLATENAME");
                 cmb.DataSource = dt;
                 cmb.DataBind();
             }
