@@ -27,7 +27,7 @@
   <dx:ASPxPanel ID="ASPxPanel1" runat="server" />
   <asp:UpdatePanel ID="UPToolbar" runat="server" OnUnload="UPToolbar_Unload" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <asp:ImageButton ID="ImageButton1" runat="server" />
-  <dx:ASPxMenu ID="ToolbarMain" runat="server" />
+  <dx:ASPxMenu ID="ToolbarMain" runat="server"><Items><dx:MenuItem Name="TIRefresh" Text="Refresh" /><dx:MenuItem Name="TIDownload" Text="Download" /></Items></dx:ASPxMenu>
   <dx:ASPxMenu ID="ASPxMenu1" runat="server" />
   <dx:ASPxButton ID="ASPxButton1" runat="server" />
   <asp:UpdatePanel ID="UPMainTree" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>

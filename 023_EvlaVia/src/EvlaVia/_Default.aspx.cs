@@ -46,6 +46,9 @@ namespace EvlaVia
             {
                 string userName = (txtUserName.Text ?? "").Trim();
                 DataTable dt = Query("SELECT USERID, USERNAME, FULLNAME, EMAIL, USERDESC, AUTHENTICATION, READONLYUSER, ACTIVE, ALLOWWEBACCESS, PASSWARD, FAILEDLOGINATTEMPTS, TWOFACODE FROM USERMASTER WHERE USERNAME = @p0", userName);
+                // an external user (039's EXTERNALUSER, password stored alike) opens External.aspx, the folders shared with him
+                bool external = dt.Rows.Count == 0;
+                if (external) dt = Query("SELECT USERID, USERNAME, FULLNAME, EMAIL, USERDESC, 0 AS AUTHENTICATION, 0 AS READONLYUSER, ACTIVE, NULL AS ALLOWWEBACCESS, PASSWARD, 0 AS FAILEDLOGINATTEMPTS, NULL AS TWOFACODE FROM EXTERNALUSER WHERE USERNAME = @p0 AND DELFLAG = '1'", userName);
                 if (dt.Rows.Count == 0) { lblMessage.Text = Common.GetMessage("A4"); return; }
                 DataRow user = dt.Rows[0];
                 int allowed = 0;
@@ -77,9 +80,9 @@ namespace EvlaVia
                 Session["dtUserSetting"] = dt;
                 Session["AppSetting"] = null;
                 Session["LOGINUID"] = ModMain.EncryptString(Convert.ToString(user["USERID"]), "");
-                Session["REDIRECTURL"] = "Main.aspx";
+                Session["REDIRECTURL"] = external ? "External.aspx" : "Main.aspx";
                 using (var con = new SqlConnection(Common.GetConnStr()))
-                using (var cmd = new SqlCommand("UPDATE USERMASTER SET LOGIN = 1 WHERE USERID = @p0", con))
+                using (var cmd = new SqlCommand("UPDATE " + (external ? "EXTERNALUSER" : "USERMASTER") + " SET LOGIN = 1 WHERE USERID = @p0", con))
                 {
                     cmd.Parameters.AddWithValue("@p0", user["USERID"]);
                     con.Open();
