@@ -262,7 +262,8 @@ namespace DevExpress.Web
 
         public virtual int SelectedIndex
         {
-            get { return Value == null ? -1 : Items.IndexOfValue(Value); }
+            // a value of the items kept from the request before (ListState.cs) has its place among them
+            get { int i = Value == null ? -1 : Items.IndexOfValue(Value); return i >= 0 || KeptItem() == null ? i : System.Array.IndexOf(kept, KeptItem()); }
             set { Value = value >= 0 && value < Items.Count ? Items[value].Value : null; }
         }
         public ListEditItem SelectedItem

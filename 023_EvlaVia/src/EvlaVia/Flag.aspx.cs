@@ -211,7 +211,7 @@ namespace EvlaVia
                                 //generate max no.
                                 objid = Common.GETMAXNO("FLAG", "", 10);
 
-                                objDB.cmdExecuteNonQuery("INSERT INTO FLAGMASTER VALUES('" + objid.Trim() + "'," +
+                                objDB.cmdExecuteNonQuery("INSERT INTO FLAGMASTER (FLAGID, FLGNAME, FLAGIMAGEID) VALUES('" + objid.Trim() + "'," +
                                                           "'" + strname.Replace("'", "''") + "'" + "," +
                                                           Convert.ToInt32(cmbFlag.Value) + ")");
 
