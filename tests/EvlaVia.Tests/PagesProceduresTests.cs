@@ -1,0 +1,134 @@
+using System.Collections.Generic;
+using System.Net;
+using System.Net.Http;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>The jobs that rest on the procedures the database scripts lacked, over HTTP: a cabinet with a section
+    /// (NewCabinet, ADDSECTION), a flag saved (Flag.aspx, GETMAXNO), a folder made from a folder template (NewFolder,
+    /// NEW_FOLDERTEMPLATEASSIGN), the e-mail job list with its log and a job deleted by a user it names
+    /// (EmailSenderJobList: GETEMAILLOG, GETEMAILREMINDERJOBSBYUSERID, DELETE_EMAILCONFIGURATION) and an external
+    /// user's folders and their contents (External.aspx, FILLFOLDERFILES_EXTERNAL).</summary>
+    [Collection("site")]
+    public class PagesProceduresTests
+    {
+        readonly SiteFixture site;
+
+        public PagesProceduresTests(SiteFixture site) { this.site = site; }
+
+        object Sql(string sql)
+        {
+            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
+            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
+            {
+                c.Open();
+                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
+            }
+        }
+
+        HttpClient Login(string user)
+        {
+            var http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer() }) { Timeout = System.TimeSpan.FromMinutes(5) };
+            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
+            Post(http, "Default.aspx", http.GetStringAsync(site.Url + "Default.aspx").Result, new Dictionary<string, string> { { "txtUserName", user }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
+            return http;
+        }
+
+        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
+
+        string Post(HttpClient http, string page, string html, Dictionary<string, string> values)
+        {
+            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
+            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
+            var body = new StringContent(string.Join("&", System.Linq.Enumerable.Select(values, v => WebUtility.UrlEncode(v.Key) + "=" + WebUtility.UrlEncode(v.Value))),
+                System.Text.Encoding.UTF8, "application/x-www-form-urlencoded");
+            return http.PostAsync(site.Url + page, body).Result.Content.ReadAsStringAsync().Result;
+        }
+
+        [Fact]
+        public void ACabinetIsCreatedWithASection()
+        {
+            var http = Login("ADMIN");
+            string form = http.GetStringAsync(site.Url + "NewCabinet.aspx").Result;
+            form = Post(http, "NewCabinet.aspx", form, new Dictionary<string, string> { { "__EVENTARGUMENT", "Sections" } });
+            form = Post(http, "NewCabinet.aspx", form, new Dictionary<string, string> { { "__EVENTARGUMENT", "Update_Section##N##Letters##Incoming letters##3##0##false" } });
+            Post(http, "NewCabinet.aspx", form, new Dictionary<string, string> { { "txtCabName", "Mail" }, { "txtCabDesc", "Mail" }, { "rdSections", "0" },
+                { "cabinetIcon", "1" }, { "blnAuditSettingCheck", "0" }, { "blnEmailAlertSettingCheck", "0" }, { "cbAlertFrequency", "Daily" }, { "__EVENTARGUMENT", "Finish" } });
+            Assert.Equal("Incoming letters", Sql("SELECT S.SECDESCRIPTION FROM SECTION S INNER JOIN FOLDERSTRUCTURE F ON F.FOLDERID = S.FOLDERID WHERE F.FOLDERNAME = 'Mail' AND S.SECTIONNAME = 'Letters' AND S.SECTYPE = 0 AND S.SECCOLOR = 3"));
+        }
+
+        [Fact]
+        public void AFlagIsSavedAndListed()
+        {
+            var http = Login("ADMIN");
+            string form = http.GetStringAsync(site.Url + "Flag.aspx").Result;
+            string page = Post(http, "Flag.aspx", form, new Dictionary<string, string> { { "__EVENTARGUMENT", "Save" }, { "txtName", "Urgent" }, { "cmbFlag", "3" }, { "hdnstrRecMode", "Save" } });
+            Assert.Matches("<td[^>]*>Urgent</td>", page);
+            Assert.Equal(3, System.Convert.ToInt32(Sql("SELECT FLAGIMAGEID FROM FLAGMASTER WHERE FLGNAME = 'Urgent'")));
+        }
+
+        [Fact]
+        public void AFolderIsMadeFromAFolderTemplate()
+        {
+            foreach (string sql in new[] {
+                "INSERT INTO PROFILE (PROFILEID, PROFILENAME, PROFILEDESC) VALUES ('PF0095', 'Project', 'Projects')",
+                "INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE, PROPERTYDESC) VALUES ('PR0095', 'Site', 'Text', 'Site')",
+                "INSERT INTO PROFILEPROPERTIES (PROFILEID, PROPERTYID, ORDERNO, REQUIREDFIELD, SEQUENCE) VALUES ('PF0095', 'PR0095', 1, 0, 1)",
+                "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG, PROFID) VALUES ('FD00000951', 'Works', NULL, GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N', 'PF0095')",
+                "INSERT INTO FOLDERTEMPLATEMASTER (TEMPLATEID, TEMPLATENAME) VALUES ('FT00000001', 'Project')",
+                "INSERT INTO FOLDERTEMPLATESTRUCTURE (FILEFOLDERID, FTID, FOLDERHEADER, FILEFOLDERNAME, FOLDERDESC, ICONID) VALUES ('FS00000001', 'FT00000001', NULL, 'Project', 'A project', 1)",
+                "INSERT INTO FOLDERTEMPLATESTRUCTURE (FILEFOLDERID, FTID, FOLDERHEADER, FILEFOLDERNAME, FOLDERDESC, ICONID) VALUES ('FS00000002', 'FT00000001', 'FS00000001', 'Drawings', 'Its drawings', 1)" })
+                Sql(sql);
+            var http = Login("ADMIN");
+            const string url = "NewFolder.aspx?PID=FD00000951";
+            string page = Post(http, url, http.GetStringAsync(site.Url + url).Result, new Dictionary<string, string> { { "__EVENTARGUMENT", "PerformSave##1" },
+                { "txtName", "Bridge" }, { "txtDesc", "Bridge" }, { "txtNotes", "" }, { "rdType", "1" }, { "cmbTemplate", "FT00000001" }, { "cmbProfile", "PF0095" } });
+            Assert.Contains("update_folder();", page);
+            object bridge = Sql("SELECT FOLDERID FROM FOLDERSTRUCTURE WHERE FOLDERNAME = 'Bridge' AND FOLDERHEADER = 'FD00000951'");
+            Assert.Equal("FS00000001", Sql("SELECT FILEFOLDERTEMPLATEID FROM FOLDERTEMPLATEASSIGN WHERE FILEFOLDERID = '" + bridge + "'"));
+            Assert.Equal("FS00000002", Sql("SELECT A.FILEFOLDERTEMPLATEID FROM FOLDERTEMPLATEASSIGN A INNER JOIN FOLDERSTRUCTURE F ON F.FOLDERID = A.FILEFOLDERID WHERE F.FOLDERNAME = 'Drawings' AND F.FOLDERHEADER = '" + bridge + "'"));
+        }
+
+        [Fact]
+        public void TheEmailJobListShowsJobsAndLogAndAUserTheJobNamesDeletesIt()
+        {
+            Sql("INSERT INTO EMAILJOBCONFIGURATION (JOBID, JOBNAME, USERGROUPIDS) VALUES (7, 'Weekly offers', 'UR0001,')");
+            Sql("INSERT INTO EMAILJOBATTACHMENTS (JOBID, ATTACHMENTID) VALUES (7, 'FL00000001')");
+            Sql("INSERT INTO SENTEMAILLOGTABLE (JOBID, JOBNAME, STATUS, SENTDATE, SUBJECT, EMAILBODY, ATTACHMENTNAME, ERRORMESSAGE) VALUES (7, 'Weekly offers', 1, GETDATE(), 'Offers', 'This week', 'offer.txt', '')");
+            var http = Login("ADMIN");
+            string page = http.GetStringAsync(site.Url + "EmailSenderJobList.aspx").Result;
+            Assert.Matches("data-field=\"JOBNAME\">Weekly offers</td>", page);
+            Assert.Matches("data-field=\"SUBJECT\">Offers</td>", page);
+
+            // the job chosen in the list and deleted (with its attachments); its sent log stays
+            page = Post(http, "EmailSenderJobList.aspx", page, new Dictionary<string, string> { { "__EVENTTARGET", "ASPxGVProfile" }, { "__EVENTARGUMENT", "SELECT|0" } });
+            page = Post(http, "EmailSenderJobList.aspx", page, new Dictionary<string, string> { { "__EVENTARGUMENT", "DELItem" } });
+            Assert.DoesNotContain("ShowRestrictionMessage", page);
+            Assert.Equal(0, System.Convert.ToInt32(Sql("SELECT COUNT(*) FROM EMAILJOBCONFIGURATION WHERE JOBID = 7")));
+            Assert.Equal(0, System.Convert.ToInt32(Sql("SELECT COUNT(*) FROM EMAILJOBATTACHMENTS WHERE JOBID = 7")));
+        }
+
+        [Fact]
+        public void AnExternalUserSeesTheFoldersSharedWithHimAndTheirContents()
+        {
+            foreach (string sql in new[] {
+                "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('FD00000961', 'Shared', NULL, GETDATE(), GETDATE(), 'UR0001', 1, 1, 'N')",
+                "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('FD00000962', 'Plans', 'FD00000961', GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N')",
+                "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000961', 'terms.txt', 'Terms', 'FD00000961', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x7465726D73, 'N')",
+                // his password stored as the administrator's (the same clear text)
+                "INSERT INTO EXTERNALUSER (USERID, USERNAME, PASSWARD, ACTIVE, DELFLAG) SELECT 'EU0001', 'guest', PASSWARD, 1, '1' FROM USERMASTER WHERE USERID = 'UR0001'",
+                "INSERT INTO EXTERNALUSERFOLDERS (USERID, FOLDERID, URIGHTS) VALUES ('EU0001', 'FD00000961', 'YNN')" })
+                Sql(sql);
+            var http = Login("guest");
+            string page = http.GetStringAsync(site.Url + "External.aspx").Result;
+            Assert.Matches("data-field=\"NAME\"[^>]*>Shared</td>", page);
+            Assert.DoesNotMatch(">Contracts</td>", page);
+
+            page = Post(http, "External.aspx", page, new Dictionary<string, string> { { "__EVENTARGUMENT", "FillGrid##" }, { "TreeMain", "FD00000961|0" } });
+            Assert.Matches("data-field=\"NAME\"[^>]*>Plans</td>", page);
+            Assert.Matches("data-field=\"NAME\"[^>]*>terms.txt</td>", page);
+        }
+    }
+}
