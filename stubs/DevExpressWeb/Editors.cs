@@ -262,8 +262,8 @@ namespace DevExpress.Web
 
         public virtual int SelectedIndex
         {
-            // a value of the items kept from the request before (ListState.cs) has its place among them
-            get { int i = Value == null ? -1 : Items.IndexOfValue(Value); return i >= 0 || KeptItem() == null ? i : System.Array.IndexOf(kept, KeptItem()); }
+            // the items kept from the request before (ListState.cs) are the list's again once a place in it is asked for
+            get { if (KeptItem() != null) RestoreKept(); return Value == null ? -1 : Items.IndexOfValue(Value); }
             set { Value = value >= 0 && value < Items.Count ? Items[value].Value : null; }
         }
         public ListEditItem SelectedItem

@@ -28,6 +28,7 @@ namespace DevExpress.Web
             var items = ShownItems.Select(i => (object)new object[] { i.Text, i.Value is System.DBNull ? null : i.Value, i.ImageUrl }).ToArray();
             return ShownItems.Any(i => i.Value != null && !i.Value.GetType().IsSerializable) ? new object[0] : items;   // only items the view state can hold
         }
+        void RestoreKept() { foreach (var i in kept) Items.Add(i); kept = null; }
         void LoadKept(object[] items) { if (items.Length > 0) kept = items.Cast<object[]>().Select(i => new ListEditItem((string)i[0], i[1], (string)i[2])).ToArray(); }
     }
 }

@@ -76,17 +76,17 @@ namespace EvlaVia.Tests
                 "INSERT INTO PROFILE (PROFILEID, PROFILENAME, PROFILEDESC) VALUES ('PF0095', 'Project', 'Projects')",
                 "INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE, PROPERTYDESC) VALUES ('PR0095', 'Site', 'Text', 'Site')",
                 "INSERT INTO PROFILEPROPERTIES (PROFILEID, PROPERTYID, ORDERNO, REQUIREDFIELD, SEQUENCE) VALUES ('PF0095', 'PR0095', 1, 0, 1)",
-                "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG, PROFID) VALUES ('FD00000951', 'Works', NULL, GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N', 'PF0095')",
+                "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG, PROFID) VALUES ('FD00000981', 'Works', NULL, GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N', 'PF0095')",
                 "INSERT INTO FOLDERTEMPLATEMASTER (TEMPLATEID, TEMPLATENAME) VALUES ('FT00000001', 'Project')",
                 "INSERT INTO FOLDERTEMPLATESTRUCTURE (FILEFOLDERID, FTID, FOLDERHEADER, FILEFOLDERNAME, FOLDERDESC, ICONID) VALUES ('FS00000001', 'FT00000001', NULL, 'Project', 'A project', 1)",
                 "INSERT INTO FOLDERTEMPLATESTRUCTURE (FILEFOLDERID, FTID, FOLDERHEADER, FILEFOLDERNAME, FOLDERDESC, ICONID) VALUES ('FS00000002', 'FT00000001', 'FS00000001', 'Drawings', 'Its drawings', 1)" })
                 Sql(sql);
             var http = Login("ADMIN");
-            const string url = "NewFolder.aspx?PID=FD00000951";
+            const string url = "NewFolder.aspx?PID=FD00000981";
             string page = Post(http, url, http.GetStringAsync(site.Url + url).Result, new Dictionary<string, string> { { "__EVENTARGUMENT", "PerformSave##1" },
                 { "txtName", "Bridge" }, { "txtDesc", "Bridge" }, { "txtNotes", "" }, { "rdType", "1" }, { "cmbTemplate", "FT00000001" }, { "cmbProfile", "PF0095" } });
             Assert.Contains("update_folder();", page);
-            object bridge = Sql("SELECT FOLDERID FROM FOLDERSTRUCTURE WHERE FOLDERNAME = 'Bridge' AND FOLDERHEADER = 'FD00000951'");
+            object bridge = Sql("SELECT FOLDERID FROM FOLDERSTRUCTURE WHERE FOLDERNAME = 'Bridge' AND FOLDERHEADER = 'FD00000981'");
             Assert.Equal("FS00000001", Sql("SELECT FILEFOLDERTEMPLATEID FROM FOLDERTEMPLATEASSIGN WHERE FILEFOLDERID = '" + bridge + "'"));
             Assert.Equal("FS00000002", Sql("SELECT A.FILEFOLDERTEMPLATEID FROM FOLDERTEMPLATEASSIGN A INNER JOIN FOLDERSTRUCTURE F ON F.FOLDERID = A.FILEFOLDERID WHERE F.FOLDERNAME = 'Drawings' AND F.FOLDERHEADER = '" + bridge + "'"));
         }
@@ -114,19 +114,19 @@ namespace EvlaVia.Tests
         public void AnExternalUserSeesTheFoldersSharedWithHimAndTheirContents()
         {
             foreach (string sql in new[] {
-                "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('FD00000961', 'Shared', NULL, GETDATE(), GETDATE(), 'UR0001', 1, 1, 'N')",
-                "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('FD00000962', 'Plans', 'FD00000961', GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N')",
-                "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000961', 'terms.txt', 'Terms', 'FD00000961', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x7465726D73, 'N')",
+                "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('FD00000991', 'Shared', NULL, GETDATE(), GETDATE(), 'UR0001', 1, 1, 'N')",
+                "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('FD00000992', 'Plans', 'FD00000991', GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N')",
+                "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000991', 'terms.txt', 'Terms', 'FD00000991', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x7465726D73, 'N')",
                 // his password stored as the administrator's (the same clear text)
                 "INSERT INTO EXTERNALUSER (USERID, USERNAME, PASSWARD, ACTIVE, DELFLAG) SELECT 'EU0001', 'guest', PASSWARD, 1, '1' FROM USERMASTER WHERE USERID = 'UR0001'",
-                "INSERT INTO EXTERNALUSERFOLDERS (USERID, FOLDERID, URIGHTS) VALUES ('EU0001', 'FD00000961', 'YNN')" })
+                "INSERT INTO EXTERNALUSERFOLDERS (USERID, FOLDERID, URIGHTS) VALUES ('EU0001', 'FD00000991', 'YNN')" })
                 Sql(sql);
             var http = Login("guest");
             string page = http.GetStringAsync(site.Url + "External.aspx").Result;
             Assert.Matches("data-field=\"NAME\"[^>]*>Shared</td>", page);
             Assert.DoesNotMatch(">Contracts</td>", page);
 
-            page = Post(http, "External.aspx", page, new Dictionary<string, string> { { "__EVENTARGUMENT", "FillGrid##" }, { "TreeMain", "FD00000961|0" } });
+            page = Post(http, "External.aspx", page, new Dictionary<string, string> { { "__EVENTARGUMENT", "FillGrid##" }, { "TreeMain", "FD00000991|0" } });
             Assert.Matches("data-field=\"NAME\"[^>]*>Plans</td>", page);
             Assert.Matches("data-field=\"NAME\"[^>]*>terms.txt</td>", page);
         }
