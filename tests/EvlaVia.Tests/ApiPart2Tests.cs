@@ -1,0 +1,132 @@
+using System.Net.Http;
+using System.Text;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>The REST API behind a token (the licence check refuses its own Login): values and a profile set on a
+    /// file, the users, a workflow run's documents and a file imported through the API.</summary>
+    [Collection("site")]
+    public class ApiPart2Tests
+    {
+        readonly SiteFixture site;
+        readonly HttpClient http = new HttpClient { Timeout = System.TimeSpan.FromMinutes(5) };
+
+        public ApiPart2Tests(SiteFixture site) { this.site = site; }
+
+        string Get(string operation) => http.GetStringAsync(site.Url + "MelranexAPI/" + operation).Result;
+
+        string Token(string userId = "UR0001", string userName = "ADMIN") =>
+            http.GetStringAsync(site.Url + "ApiToken.ashx?UserID=" + userId + "&UserName=" + userName).Result.Trim();
+
+        /// <summary>Posts a clsSetMethod (its members in the contract's order, by name) to an operation.</summary>
+        string Post(string operation, params string[] members)
+        {
+            var xml = new StringBuilder("<clsSetMethod xmlns=\"\">");
+            for (int i = 0; i < members.Length; i += 2)
+                xml.Append("<" + members[i] + ">" + System.Security.SecurityElement.Escape(members[i + 1]) + "</" + members[i] + ">");
+            xml.Append("</clsSetMethod>");
+            var content = new StringContent(xml.ToString(), Encoding.UTF8, "application/xml");
+            return http.PostAsync(site.Url + "MelranexAPI/" + operation, content).Result.Content.ReadAsStringAsync().Result;
+        }
+
+        static ByteArrayContent Bytes(string text)
+        {
+            var content = new ByteArrayContent(Encoding.ASCII.GetBytes(text));
+            content.Headers.ContentType = new System.Net.Http.Headers.MediaTypeHeaderValue("application/octet-stream");
+            return content;
+        }
+
+        void Sql(string sql)
+        {
+            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
+            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
+            {
+                c.Open();
+                new System.Data.SqlClient.SqlCommand(sql, c).ExecuteNonQuery();
+            }
+        }
+
+        [Fact]
+        public void BehindATokenTheApiSetsAFilesValuesAndAProfileTheFolderOffers()
+        {
+            // a cabinet whose profile template offers "Invoice" (index "Number"), not "Memo"
+            Sql("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, FOLDERDELETEFLAG, PROFILEID) VALUES ('FD00000931', 'Invoices', '0', GETDATE(), GETDATE(), 'UR0001', 'N', 'PT0931')");
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000931', 'bill.txt', 'FD00000931', GETDATE(), GETDATE(), 'UR0001', 1, 0x41, 'N')");
+            Sql("INSERT INTO PROFILE (PROFILEID, PROFILENAME) VALUES ('PR0931', 'Invoice'), ('PR0932', 'Memo')");
+            Sql("INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE) VALUES ('PP0931', 'Number', 'TEXT')");
+            Sql("INSERT INTO PROFILEPROPERTIES (PROFILEID, PROPERTYID, SEQUENCE) VALUES ('PR0931', 'PP0931', 1)");
+            Sql("INSERT INTO PROFILETEMPLATE (PROFTEMPID, PROFILEID, DEFAULTPROFILE) VALUES ('PT0931', 'PR0931', 1)");
+            string token = Token();
+
+            Assert.Contains("<StatusCode>0</StatusCode>", Post("SetDescription", "Desc", "March bill", "FFID", "FL00000931", "TokenID", token));
+            Assert.Contains("<StatusCode>0</StatusCode>", Post("SetDocNotes", "FFID", "FL00000931", "Notes", "paid", "TokenID", token));
+            string set = Post("SetProfile", "FFID", "FL00000931", "IndexValues", "<Indexes><Index>Number</Index><IndexValue>A-17</IndexValue></Indexes>",
+                "ProfileName", "invoice", "TokenID", token);
+            Assert.Contains("<StatusCode>0</StatusCode>", set);
+            // a profile the folder does not offer is refused
+            Assert.Contains("The passed profile is not allowed on specified file/folder",
+                Post("SetProfile", "FFID", "FL00000931", "ProfileName", "Memo", "TokenID", token));
+
+            string info = Get("DV_GetInfo?TokenID=" + token + "&FFID=FL00000931");
+            Assert.Contains("<StatusCode>0</StatusCode>", info);
+            Assert.Contains("March bill", info);
+            Assert.Contains("paid", info);
+            Assert.Contains("Invoice", info);
+            Assert.Contains("A-17", info);
+            Assert.DoesNotContain("Memo", info);
+        }
+
+        [Fact]
+        public void BehindATokenTheApiGivesAUsersDetailsAndGroupsToAnAdministratorOnly()
+        {
+            string user = Get("GetUserDetailsByName?TokenID=" + Token() + "&UserName=admin");
+            Assert.Contains("<StatusCode>0</StatusCode>", user);
+            Assert.Contains("UR0001", user);
+            Assert.DoesNotContain("PASSWARD", user);
+            Assert.Contains("Administrators", Get("GetUserGroup?TokenID=" + Token() + "&UserID=UR0001"));
+            // another user's token: the groups are refused, the administrator's details are not given
+            string clerk = Token("UR0002", "CLERK");
+            Assert.DoesNotContain("Administrators", Get("GetUserGroup?TokenID=" + clerk + "&UserID=UR0001"));
+            Assert.DoesNotContain("UR0001", Get("GetUserDetailsByName?TokenID=" + clerk + "&UserName=admin"));
+        }
+
+        [Fact]
+        public void BehindATokenTheApiListsAWorkflowRunsDocumentsReferencesAndAttachments()
+        {
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILEDELETEFLAG) VALUES ('FL00000941', 'order.pdf', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 'N'), ('FL00000942', 'terms.pdf', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 'N'), ('FL00000943', 'receipt.pdf', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 'N')");
+            Sql("INSERT INTO WFMASTER (WFID, WFNAME, WFDESC) VALUES ('WF00000941', 'Purchase', 'Approves orders')");
+            Sql("INSERT INTO WFINSTANCEMASTER (INSTANCEID, WFID, WFNAME_LOG, DOCIDS, INITIATEDATE, INITIATEDBY_LOG, PROCESSID) VALUES (941, 'WF00000941', 'Purchase', 'FL00000941', GETDATE(), 'ADMIN', 9411)");
+            Sql("INSERT INTO WFINSTANCEDETAILS (PROCESSID, INSTANCEID, STEPNAME_LOG, REFDOCSID_LOG) VALUES (9411, 941, 'Check', 'FL00000942')");
+            Sql("INSERT INTO WFUSERACTIONS (USERACTIONID, PROCESSID, ACTIONBY_LOG, ACTIONDATE, TRANSITIONNAME_LOG, COMMENTS, ATTACHDOCSID, STEPNAME) VALUES (9411, 9411, 'ADMIN', GETDATE(), 'Approve', 'fine', 'FL00000943', 'Check')");
+
+            string docs = Get("GetWFDocListByInstanceID?TokenID=" + Token() + "&InstanceID=941");
+            Assert.Contains("<StatusCode>0</StatusCode>", docs);
+            Assert.Matches("<WFDocuments>.*order\\.pdf.*</WFDocuments>", docs);
+            Assert.Matches("<WFReference>.*terms\\.pdf.*</WFReference>", docs);
+            Assert.Contains("receipt.pdf", docs);
+            Assert.Contains("Approve", docs);
+            Assert.Contains("Approves orders", docs);
+        }
+
+        [Fact]
+        public void BehindATokenTheApiImportsAFileIntoAFolder()
+        {
+            string token = Token();
+            // every variable of the operation's URL is given (Mono's WCF reads a missing one from the body)
+            const string rest = "&DocNotes=&Desc=sent&Profile=&IndexValues=&Section=&Duplicate=&FlagName=";
+            var sent = http.PostAsync(site.Url + "MelranexAPI/NewFile?TokenID=" + token + "&Name=upload.txt&ParentID=FD00000001" + rest,
+                Bytes("from the api")).Result.Content.ReadAsStringAsync().Result;
+            Assert.Contains("<StatusCode>0</StatusCode>", sent);
+
+            string found = Get("GetFilesByName?TokenID=" + token + "&FileName=upload.txt");
+            string id = Regex.Match(found, "<FileID>(FL[0-9]+)</FileID>").Groups[1].Value;
+            Assert.NotEqual("", id);
+            Assert.Equal("from the api", http.GetStringAsync(site.Url + "MelranexAPI/DownloadFile?TokenID=" + token + "&FileID=" + id).Result);
+            // an empty file is not imported
+            Assert.Contains("<StatusCode>1</StatusCode>", http.PostAsync(site.Url + "MelranexAPI/NewFile?TokenID=" + token + "&Name=empty.txt&ParentID=FD00000001" + rest,
+                Bytes("")).Result.Content.ReadAsStringAsync().Result);
+        }
+    }
+}
