@@ -2452,7 +2452,8 @@ GO
 -- 023 EvlaVia's REST API (Melranex.svc.Folder.cs ExecuteStoreProcedureFolderDetail): folder lists with the columns
 -- fillListofFolderDetail reads. FLAG (RESTMelranex.Folder_getlistFlag): 0 folders checked out, 1 the cabinets,
 -- 2 folders checked out by USERID, 3 folders with flag FOLDERFLAG (name), 4/5/6 folders created/modified/accessed in
--- the last DAYS days (by USERID when given), 7 the folder at PATH (its name path), 8 the folders and files in FOLDERID
+-- the last DAYS days (by USERID when given), 7 the files and folders related to FOLDERID (GetFolderRelations: FILEID,
+-- FILEDESC, LOCATION; FILEFOLDERRELATION, either side), 8 the folders and files in FOLDERID
 -- (the search's columns) and the security rows of their SEIDs. The API's folder details (Melranex.4.svc.cs) name a
 -- folder instead: FLAG 1 or 3 with FOLDERID, 2 with PATH give that folder and then its index values (PROPERTYNAME,
 -- PROPERTYVALUE); 6 with FOLDERNAME the folders whose name contains it. INCLUDEFILES/INCLUDECHILD are not used here.
@@ -2464,6 +2465,11 @@ BEGIN
     SET NOCOUNT ON
     DECLARE @ONE BIT
     SET @ONE = CASE WHEN @FLAG IN (1, 3) AND @FOLDERID IS NOT NULL OR @FLAG = 2 AND @PATH IS NOT NULL THEN 1 ELSE 0 END
+    IF @FLAG = 7
+    BEGIN
+        EXEC API_FILEDETAIL @FLAG = 20, @FILEID = @FOLDERID
+        RETURN
+    END
     IF @FLAG = 8
     BEGIN
         SELECT F.FOLDERID AS FFID, F.FOLDERHEADER AS PARENTID, F.FOLDERNAME AS FNAME, F.FOLDERDESC AS FDESC,
@@ -2511,8 +2517,7 @@ BEGIN
             OR @FLAG = 3 AND G.FLGNAME = @FOLDERFLAG
             OR @FLAG = 4 AND F.FOLDERCREATEDATE >= DATEADD(DAY, -@DAYS, GETDATE()) AND (ISNULL(@USERID, '') = '' OR F.OWNERID = @USERID)
             OR @FLAG = 5 AND F.FOLDERMODIFIEDDATE >= DATEADD(DAY, -@DAYS, GETDATE()) AND (ISNULL(@USERID, '') = '' OR F.OWNERID = @USERID)
-            OR @FLAG = 6 AND @FOLDERNAME IS NULL AND F.FOLDERACCESSEDDATE >= DATEADD(DAY, -@DAYS, GETDATE()) AND (ISNULL(@USERID, '') = '' OR F.OWNERID = @USERID)
-            OR @FLAG = 7 AND DBO.NAMEPATH(F.FOLDERID, 'N') = @PATH))
+            OR @FLAG = 6 AND @FOLDERNAME IS NULL AND F.FOLDERACCESSEDDATE >= DATEADD(DAY, -@DAYS, GETDATE()) AND (ISNULL(@USERID, '') = '' OR F.OWNERID = @USERID)))
     ORDER BY F.FOLDERNAME
     IF @ONE = 1
         SELECT R.PROPERTYNAME, V.PROPERTYVALUE FROM FOLDERPROPERTIES V INNER JOIN PROPERTIES R ON R.PROPERTYID = V.PROPERTYID
@@ -2523,7 +2528,8 @@ GO
 -- file FILEID (15: the file at the name path PATH), then a 2nd result set of its index values (PROPERTYNAME,
 -- PROPERTYVALUE); 2 files whose name contains
 -- FILENAME; 17 files with flag FILEFLAG (name); 22/23/24 files modified/created/accessed in the last DAYS days (by
--- USERID when given). Other flags answer no rows; the remaining parameters are not used here.
+-- USERID when given); 20 the files and folders related to FILEID (GetFileRelations: FILEID, FILEDESC, LOCATION;
+-- FILEFOLDERRELATION, either side). Other flags answer no rows; the remaining parameters are not used here.
 CREATE PROCEDURE API_FILEDETAIL @FLAG INT = NULL, @FILEID VARCHAR(10) = NULL, @FILENAME NVARCHAR(255) = NULL,
     @OWNERNAME NVARCHAR(255) = NULL, @CRDATE DATETIME = NULL, @MODDATE DATETIME = NULL, @ACCDATE DATETIME = NULL,
     @SIZE BIGINT = NULL, @USERID CHAR(6) = NULL, @PAGE INT = NULL, @PROFILENAME NVARCHAR(255) = NULL,
@@ -2532,6 +2538,16 @@ CREATE PROCEDURE API_FILEDETAIL @FLAG INT = NULL, @FILEID VARCHAR(10) = NULL, @F
 AS
 BEGIN
     SET NOCOUNT ON
+    IF @FLAG = 20
+    BEGIN
+        SELECT R.FFID AS FILEID, ISNULL(COALESCE(C.FILEDESC, F.FOLDERDESC), '') AS FILEDESC, DBO.NAMEPATH(R.FFID, 'N') AS LOCATION
+        FROM (SELECT FIDBELONGSTO AS FFID FROM FILEFOLDERRELATION WHERE FID = @FILEID
+              UNION SELECT FID FROM FILEFOLDERRELATION WHERE FIDBELONGSTO = @FILEID) R
+            LEFT JOIN CONTAINER C ON C.FILEID = R.FFID LEFT JOIN FOLDERSTRUCTURE F ON F.FOLDERID = R.FFID
+        WHERE DBO.ISFILEFOLDEREXIST(R.FFID) = 'T'
+        ORDER BY LOCATION
+        RETURN
+    END
     SELECT C.FILEID, C.FOLDERID, ISNULL(C.OWNERID, '') AS OWNERID, ISNULL(U.USERNAME, '') AS USERNAME, C.FILENAME,
         ISNULL(C.FILEDESC, '') AS FILEDESC, C.FILECREATEDDATE, C.FILEMODIFIEDDATE, C.FILEACCESSEDDATE,
         ISNULL(C.FILESIZE, 0) AS FILESIZE, C.CHECKOUTFLG, ISNULL(C.CHECKOUTBY, '') AS CHECKOUTBY,
