@@ -124,6 +124,12 @@ namespace EvlaVia.Tests
             string id = Regex.Match(found, "<FileID>(FL[0-9]+)</FileID>").Groups[1].Value;
             Assert.NotEqual("", id);
             Assert.Equal("from the api", http.GetStringAsync(site.Url + "MelranexAPI/DownloadFile?TokenID=" + token + "&FileID=" + id).Result);
+            // in two steps: the content kept in the site's upload folder under a stamped name, then stored under that name
+            string kept = Regex.Match(http.PostAsync(site.Url + "MelranexAPI/NewFileStep1?Name=second.txt&Pdf=N", Bytes("in two steps")).Result
+                .Content.ReadAsStringAsync().Result, "<StatusCode>0</StatusCode><Message>([^<]+)</Message>").Groups[1].Value;
+            Assert.EndsWith("second.txt", kept);
+            Assert.Contains("<StatusCode>0</StatusCode>", Post("NewFileStep2", "Name", "second.txt", "ParentID", "FD00000001", "TimeStampFileName", kept, "TokenID", token));
+            Assert.Contains("<FileName>second.txt</FileName>", Get("GetFilesByName?TokenID=" + token + "&FileName=second.txt"));
             // an empty file is not imported
             Assert.Contains("<StatusCode>1</StatusCode>", http.PostAsync(site.Url + "MelranexAPI/NewFile?TokenID=" + token + "&Name=empty.txt&ParentID=FD00000001" + rest,
                 Bytes("")).Result.Content.ReadAsStringAsync().Result);
