@@ -740,6 +740,8 @@ BEGIN
         SET @DIDS = SUBSTRING(@DIDS, CHARINDEX(',', @DIDS) + 1, LEN(@DIDS) + 1)
     END
     RETURN
+END
+GO
 -- 023 EvlaVia's REST API: the ID of the profile named NAME (any case), '-1' when there is none.
 CREATE FUNCTION DBO.GETPROFILEBYNAME (@NAME NVARCHAR(255))
 RETURNS VARCHAR(6)

@@ -4182,6 +4182,8 @@ BEGIN
         UPDATE FOLDERSTRUCTURE SET FOLDERDELETEFLAG = 'N', SELFDELETEFLAG = NULL, DELETEDDATE = NULL, DELETEBY = NULL WHERE FOLDERID = @CUR
         SELECT @CUR = FOLDERHEADER FROM FOLDERSTRUCTURE WHERE FOLDERID = @CUR
     END
+END
+GO
 -- 023 EvlaVia's REST API (ExecuteStoreProcedurePostMethod: SetFlag, SetDescription, SetDocNotes, SetProfile, SetSection,
 -- Rename, NewFile, NewFolder): one value set on the file or folder FFID for user UID. FLAG 1 its flag named FLGNAME
 -- (none clears it; through FLG_FLAG_ASSIGNCLEAR, as the explorer sets a flag), 2 its description DESCR, 3 its notes
