@@ -124,6 +124,8 @@ namespace EvlaVia.Tests
             string id = Regex.Match(found, "<FileID>(FL[0-9]+)</FileID>").Groups[1].Value;
             Assert.NotEqual("", id);
             Assert.Equal("from the api", http.GetStringAsync(site.Url + "MelranexAPI/DownloadFile?TokenID=" + token + "&FileID=" + id).Result);
+            // the mobile client's folder list shows it
+            Assert.Contains("<FID>" + id + "</FID>", Get("DV_FillFoldersFiles?TokenID=" + token + "&FFID=FD00000001&UserID=UR0001"));
             // in two steps: the content kept in the site's upload folder under a stamped name, then stored under that name
             string kept = Regex.Match(http.PostAsync(site.Url + "MelranexAPI/NewFileStep1?Name=second.txt&Pdf=N", Bytes("in two steps")).Result
                 .Content.ReadAsStringAsync().Result, "<StatusCode>0</StatusCode><Message>([^<]+)</Message>").Groups[1].Value;
