@@ -76,6 +76,11 @@ namespace EvlaVia.Tests
             Assert.Contains("Invoice", info);
             Assert.Contains("A-17", info);
             Assert.DoesNotContain("Memo", info);
+
+            // the mobile client sends the index values in its URL (XML: request validation is the pages' own, which is off)
+            string values = System.Uri.EscapeDataString("<Indexes><Index>Number</Index><IndexValue>B-18</IndexValue></Indexes>");
+            Assert.Contains("<StatusCode>0</StatusCode>", Get("DV_UpdateProfile?TokenID=" + token + "&FFID=FL00000931&Profile=Invoice&IndexValue=" + values));
+            Assert.Contains("B-18", Get("DV_GetInfo?TokenID=" + token + "&FFID=FL00000931"));
         }
 
         [Fact]
