@@ -742,6 +742,12 @@ BEGIN
     RETURN
 END
 GO
+-- 023 EvlaVia (WFDocsList): S, the reference documents (comma-separated file ids) of each step an instance reached.
+CREATE FUNCTION DBO.WF_GETREFDOCSLIST (@INSTANCEID INT)
+RETURNS TABLE
+AS
+RETURN (SELECT REFDOCSID_LOG AS S FROM WFINSTANCEDETAILS WHERE INSTANCEID = @INSTANCEID AND ISNULL(REFDOCSID_LOG, '') <> '')
+GO
 -- 023 EvlaVia's REST API: the ID of the profile named NAME (any case), '-1' when there is none.
 CREATE FUNCTION DBO.GETPROFILEBYNAME (@NAME NVARCHAR(255))
 RETURNS VARCHAR(6)

@@ -496,11 +496,15 @@ Namespace MelranexWorkflow
                 InitiateDate = Now
                 InitiatedBy_Log = TriggeredBy
                 SaveObject("WFINSTANCEMASTER", "InstanceID", Me, GetType(IWFinstanceMaster), SaveMode.Insert)
+                ' the log the history pages and reports read (WFINSTANCEMASTER_LOG)
+                Execute("INSERT INTO WFINSTANCEMASTER_LOG (INSTANCEID,WFID,WFNAME,DOCIDS,DOCNAMES,MANAGERS,WATCHERS,TRIGGERTYPE,TRIGGEREDBY,INITIATEDATE,COMMENTS) SELECT @I,@W,@N,@D,@DN,DBO.GETNAMELIST(@M),DBO.GETNAMELIST(@WA),@T,ISNULL((SELECT USERNAME FROM USERMASTER WHERE USERID=@B),@B),@DT,@C",
+                        "I", InstanceID, "W", WFID, "N", WFname_Log, "D", DocIDs, "DN", DocNames_Log, "M", Managers, "WA", Watchers, "T", TriggerType, "B", TriggeredBy, "DT", InitiateDate, "C", Comments)
                 Dim objDetails As New WFinstanceDetails With {
                     .ProcessID = ProcessID, .InstanceID = InstanceID, .StepID = CurrentStep, .StepName_Log = objStep.STEPNAME,
                     .StepInstructions_Log = objStep.STEPINSTRUCTIONS, .AssignedDate = Now, .DueDate = Now.AddDays(objStep.DUEBY),
                     .AssignType = WFAssignType.InitiateWF, .AssignedBy = TriggeredBy, .ParticipantList_Log = Participants, .NextParticipant = Participants}
                 SaveObject("WFINSTANCEDETAILS", "ProcessID", objDetails, GetType(IWFinstanceDetails), SaveMode.Insert)
+                LogProcess(objDetails)
                 InstanceDetails.Add(objDetails)
                 Return True
             Catch ex As Exception
@@ -510,10 +514,17 @@ Namespace MelranexWorkflow
             End Try
         End Function
 
+        ''' <summary>The step reached, in the log the history reads (WFINSTANCEDDETAILS_LOG: names, not ids).</summary>
+        Friend Shared Sub LogProcess(ByVal objDetails As WFinstanceDetails)
+            Execute("INSERT INTO WFINSTANCEDDETAILS_LOG (PROCESSID,INSTANCEID,STEPNAME,STEPINSTRUCTIONS,PARTICIPANTLIST,ASSIGNEDDATE) SELECT @P,@I,@S,@SI,DBO.GETNAMELIST(@PA),@DT",
+                    "P", objDetails.ProcessID, "I", objDetails.InstanceID, "S", objDetails.StepName_Log, "SI", objDetails.StepInstructions_Log, "PA", objDetails.ParticipantList_Log, "DT", objDetails.AssignedDate)
+        End Sub
+
         Public Function CancelledWorkflow() As Boolean
             Try
                 Execute("UPDATE WFINSTANCEMASTER SET CANCELLED=1,CANCELLEDDATE=GETDATE(),CANCELLATIONTYPE=@TYPE,CANCELLEDBY=@BY,COMMENTS=@COMMENTS WHERE INSTANCEID=@ID",
                         "TYPE", CancellationType, "BY", CancelledBy, "COMMENTS", Comments, "ID", InstanceID)
+                Execute("UPDATE WFINSTANCEMASTER_LOG SET CANCELLED=1,CANCELLEDDATE=GETDATE(),CANCELLEDBY=@BY WHERE INSTANCEID=@ID", "BY", CancelledBy, "ID", InstanceID)
                 Cancelled = True
                 Return True
             Catch ex As Exception
@@ -613,6 +624,7 @@ Namespace MelranexWorkflow
         Public Function DelegateTaskTo(ByVal ProcessID As Integer, ByVal FromUser As String, ByVal ToUser As String) As Boolean
             Try
                 Execute("UPDATE WFINSTANCEDETAILS SET DELEGATEDTO=@TO,DELEGATEDBY=@BY WHERE PROCESSID=@P", "TO", ToUser, "BY", FromUser, "P", ProcessID)
+                Execute("UPDATE WFINSTANCEDDETAILS_LOG SET DELEGATION=DBO.GETNAMELIST(@TO) WHERE PROCESSID=@P", "TO", ToUser, "P", ProcessID)
                 Return True
             Catch ex As Exception
                 WriteLog(ex.ToString)
@@ -640,6 +652,9 @@ Namespace MelranexWorkflow
                 UserFullname = CStr(objDB.cmdExecuteScalar("SELECT USERNAME FROM USERMASTER WHERE USERID='" & Replace(ActionBy, "'", "''") & "'", True) & "")
                 ActionBy_Log = UserFullname
                 SaveObject("WFUSERACTIONS", "UserActionID", Me, GetType(IWFuserActions), SaveMode.Insert)
+                Execute("INSERT INTO WFUSERACTIONS_LOG (USERACTIONID,PROCESSID,TRANSITIONNAME,ACTIONBY,ACTIONDATE,COMMENTS,ATTACHDOCSID,ATTACHDOCSNAME) VALUES (@U,@P,@T,@B,@D,@C,@A,@AN)",
+                        "U", UserActionID, "P", ProcessID, "T", TransitionName_Log, "B", ActionBy_Log, "D", ActionDate, "C", Comments, "A", AttachDocsID, "AN", AttachDocsName_Log)
+                Execute("UPDATE WFINSTANCEDDETAILS_LOG SET DAYSTAKEN=DATEDIFF(DAY,ASSIGNEDDATE,GETDATE()) WHERE PROCESSID=@P", "P", ProcessID)
 
                 Dim intActed As Integer = QueryTable("SELECT DISTINCT ACTIONBY FROM WFUSERACTIONS WHERE PROCESSID=@P AND TRANSID=@T", "P", ProcessID, "T", TransID).Rows.Count
                 Select Case objTrans.TRANSOCCURSWHEN
@@ -652,6 +667,7 @@ Namespace MelranexWorkflow
                 If objTrans.COMPLETESWF OrElse (objTrans.MOVESTOSTEP & "") = "" Then
                     Execute("UPDATE WFINSTANCEMASTER SET COMPLETED=1,COMPLETEDDATE=GETDATE(),COMPLETIONTYPE=@TYPE,COMPLETEDBY=@BY WHERE INSTANCEID=@I",
                             "TYPE", CompletionType, "BY", ActionBy, "I", InstanceID)
+                    Execute("UPDATE WFINSTANCEMASTER_LOG SET COMPLETED=1,COMPLETEDDATE=GETDATE(),COMPLETEDBY=@BY WHERE INSTANCEID=@I", "BY", ActionBy, "I", InstanceID)
                 Else
                     Dim objNext As New WFSteps(objTrans.MOVESTOSTEP)
                     Dim objDetails As New WFinstanceDetails With {
@@ -662,6 +678,7 @@ Namespace MelranexWorkflow
                         .AssignType = AssignType, .AssignedBy = ActionBy, .ParticipantList_Log = NextParticipants, .NextParticipant = NextParticipants,
                         .Subject = objTrans.SUBJECT, .Message = objTrans.MESSAGE}
                     SaveObject("WFINSTANCEDETAILS", "ProcessID", objDetails, GetType(IWFinstanceDetails), SaveMode.Insert)
+                    WFInstance.LogProcess(objDetails)
                     Execute("UPDATE WFINSTANCEMASTER SET CURRENTSTEP=@S,CURRENTSTEPNAME=@N,PROCESSID=@P,PARTICIPANTS=@PA WHERE INSTANCEID=@I",
                             "S", objNext.STEPID, "N", objNext.STEPNAME, "P", objDetails.ProcessID, "PA", NextParticipants, "I", InstanceID)
                 End If
