@@ -98,12 +98,12 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
-        public void BehindATokenTheApiListsAWorkflowRunsDocumentsReferencesAndAttachments()
+        public void BehindATokenTheApiListsAWorkflowRunsDocumentsStepsAndTheWorkList()
         {
             Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILEDELETEFLAG) VALUES ('FL00000941', 'order.pdf', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 'N'), ('FL00000942', 'terms.pdf', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 'N'), ('FL00000943', 'receipt.pdf', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 'N')");
             Sql("INSERT INTO WFMASTER (WFID, WFNAME, WFDESC) VALUES ('WF00000941', 'Purchase', 'Approves orders')");
-            Sql("INSERT INTO WFINSTANCEMASTER (INSTANCEID, WFID, WFNAME_LOG, DOCIDS, INITIATEDATE, INITIATEDBY_LOG, PROCESSID) VALUES (941, 'WF00000941', 'Purchase', 'FL00000941', GETDATE(), 'ADMIN', 9411)");
-            Sql("INSERT INTO WFINSTANCEDETAILS (PROCESSID, INSTANCEID, STEPNAME_LOG, REFDOCSID_LOG) VALUES (9411, 941, 'Check', 'FL00000942')");
+            Sql("INSERT INTO WFINSTANCEMASTER (INSTANCEID, WFID, WFNAME_LOG, DOCIDS, INITIATEDATE, INITIATEDBY_LOG, PROCESSID, CURRENTSTEP, CURRENTSTEPNAME) VALUES (941, 'WF00000941', 'Purchase', 'FL00000941', GETDATE(), 'ADMIN', 9412, 'ST00000942', 'Sign')");
+            Sql("INSERT INTO WFINSTANCEDETAILS (PROCESSID, INSTANCEID, STEPID, STEPNAME_LOG, STEPINSTRUCTIONS_LOG, REFDOCSID_LOG, ASSIGNEDDATE, DUEDATE, PARTICIPANTLIST_LOG, NEXTPARTICIPANT) VALUES (9411, 941, 'ST00000941', 'Check', 'look at the order', 'FL00000942', GETDATE(), GETDATE(), 'UR0001', 'UR0001'), (9412, 941, 'ST00000942', 'Sign', 'sign the order', NULL, GETDATE(), GETDATE(), 'UR0001', 'UR0001')");
             Sql("INSERT INTO WFUSERACTIONS (USERACTIONID, PROCESSID, ACTIONBY_LOG, ACTIONDATE, TRANSITIONNAME_LOG, COMMENTS, ATTACHDOCSID, STEPNAME) VALUES (9411, 9411, 'ADMIN', GETDATE(), 'Approve', 'fine', 'FL00000943', 'Check')");
 
             string docs = Get("GetWFDocListByInstanceID?TokenID=" + Token() + "&InstanceID=941");
@@ -113,6 +113,11 @@ namespace EvlaVia.Tests
             Assert.Contains("receipt.pdf", docs);
             Assert.Contains("Approve", docs);
             Assert.Contains("Approves orders", docs);
+            // the run waits for the administrator at its current step (his work list); its details give each step
+            Assert.Matches("<InstanceID>941</InstanceID>.*<StepName>Sign</StepName>", Get("WorkFlowList?TokenID=" + Token() + "&Mode=0"));
+            string steps = Get("GetWFDetailsbyInstanceID?TokenID=" + Token() + "&InstanceID=941");
+            Assert.Contains("look at the order", steps);
+            Assert.Contains("sign the order", steps);
         }
 
         [Fact]
