@@ -14,7 +14,14 @@ namespace DevExpress.Web
         object[] savedColumns;
         /// <summary>The page's handler that hands the grid its data (the grid binds itself only when it has one).</summary>
         public new event EventHandler DataBinding { add { handsData = true; base.DataBinding += value; } remove { base.DataBinding -= value; } }
-        protected override void OnDataBinding(EventArgs e) { boundThisRequest = true; base.OnDataBinding(e); }
+        protected override void OnDataBinding(EventArgs e)
+        {
+            boundThisRequest = true;
+            // a page that binds its grid again on a post-back without making its columns finds the kept ones (as its
+            // handlers' column templates expect them)
+            if (savedColumns != null && Columns.Count == 0) RestoreColumns();
+            base.OnDataBinding(e);
+        }
         // The grid's overrides in one place: the edit form's command and editing row (Grid.cs), the focused row and the
         // binding in a post-back (ClientApi.cs), the kept columns (here).
         protected override void OnInit(EventArgs e) { base.OnInit(e); CustomCallback += EditCommand; TakeFocusedRow(); }
@@ -31,15 +38,16 @@ namespace DevExpress.Web
             foreach (GridViewColumn c in Columns)
                 cols.Add(new object[] { c.GetType().AssemblyQualifiedName, c.FieldName, c.Caption, c.Name, c.Visible, c.VisibleIndex, c.Width.ToString(),
                     (c as GridViewDataColumn)?.PropertiesEdit.DisplayFormatString });
-            return new object[] { base.SaveViewState(), cols.ToArray(), EditingRowVisibleIndex };
+            return new object[] { base.SaveViewState(), cols.ToArray(), EditingRowVisibleIndex, handsData ? null : SaveRows() };
         }
         protected override void LoadViewState(object state)
         {
             var s = state as object[];
-            if (s == null || s.Length != 3 || !(s[1] is object[])) { base.LoadViewState(state); return; }
+            if (s == null || s.Length != 4 || !(s[1] is object[])) { base.LoadViewState(state); return; }
             base.LoadViewState(s[0]);
             if (((object[])s[1]).Length > 0) savedColumns = (object[])s[1];
             if (s[2] is int i && i >= 0) StartEdit(i);   // the row being edited (Grid.cs's edit form)
+            if (s[3] is object[] kept) LoadRows(kept);
         }
         void RestoreColumns()
         {
