@@ -5017,7 +5017,7 @@ GO
 -- 023 EvlaVia's REST API (ExecuteStoreProcedurePostMethod: SetFlag, SetDescription, SetDocNotes, SetProfile, SetSection,
 -- Rename, NewFile, NewFolder): one value set on the file or folder FFID for user UID. FLAG 1 its flag named FLGNAME
 -- (none clears it; through FLG_FLAG_ASSIGNCLEAR, as the explorer sets a flag), 2 its description DESCR, 3 its notes
--- NOTES, 4 the profile named PRONAME, 5 the section named SECNAME (one of the sections of the folder it is in), 6 its
+-- NOTES, 4 the profile named PRONAME, 5 the section named SECNAME (offered in the folder it is in), 6 its
 -- name NEWNAME. RETURN is 0, or 1 when the named flag, profile or section is not there (nothing is set). FLAG 7 lists
 -- the profiles offered at FFID, as the import and property pages offer them: those of the profile template of the
 -- folder (of a file's folder) in PROFILETEMPLATE.
@@ -5077,8 +5077,8 @@ BEGIN
     END
     ELSE IF @FLAG = 5
     BEGIN
-        SELECT @ID = SECTIONID FROM SECTION WHERE FOLDERID = @FOLDER AND UPPER(SECTIONNAME) = UPPER(@SECNAME)
-        IF @ID IS NULL
+        EXEC GET_SECTIONIDBYNAME @SECNAME, @FOLDER, @ID OUTPUT
+        IF @ID = '-1'
             SET @RETURN = 1
         ELSE
         BEGIN
@@ -5091,17 +5091,6 @@ BEGIN
         UPDATE CONTAINER SET FILENAME = @NEWNAME WHERE FILEID = @FFID
         UPDATE FOLDERSTRUCTURE SET FOLDERNAME = @NEWNAME WHERE FOLDERID = @FFID
     END
-END
-GO
--- 023 EvlaVia's REST API (NewFile, NewFolder, NewFileStep2): the ID of the section named SECTIONNAME (any case) of the
--- folder FOLDERID, '-1' when it has none of that name.
-CREATE PROCEDURE GET_SECTIONIDBYNAME @SECTIONNAME NVARCHAR(240), @FOLDERID VARCHAR(10), @SECTIONID VARCHAR(10) = NULL OUTPUT
-AS
-BEGIN
-    SET NOCOUNT ON
-    SET @SECTIONID = NULL
-    SELECT @SECTIONID = SECTIONID FROM SECTION WHERE FOLDERID = @FOLDERID AND UPPER(SECTIONNAME) = UPPER(@SECTIONNAME)
-    SET @SECTIONID = ISNULL(@SECTIONID, '-1')
 END
 GO
 -- 023 EvlaVia's REST API (ExecuteStoreProcedureUserDetail): the users, with the columns its logins and user lists read

@@ -6,7 +6,7 @@ using Xunit;
 namespace EvlaVia.Tests
 {
     /// <summary>The REST API behind a token (the licence check refuses its own Login): values and a profile set on a
-    /// file, the users, a workflow run's documents and a file imported through the API.</summary>
+    /// file, the users, a workflow run's documents, a file imported through the API and the items related to others.</summary>
     [Collection("site")]
     public class ApiPart2Tests
     {
@@ -48,28 +48,31 @@ namespace EvlaVia.Tests
             }
         }
 
+        // The rows a test adds have IDs of their own range, above the ones other tests add and far apart (the program
+        // numbers a new file or folder as the highest ID plus one).
+
         [Fact]
         public void BehindATokenTheApiSetsAFilesValuesAndAProfileTheFolderOffers()
         {
             // a cabinet whose profile template offers "Invoice" (index "Number"), not "Memo"
-            Sql("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, FOLDERDELETEFLAG, PROFILEID) VALUES ('FD00000931', 'Invoices', '0', GETDATE(), GETDATE(), 'UR0001', 'N', 'PT0931')");
-            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000931', 'bill.txt', 'FD00000931', GETDATE(), GETDATE(), 'UR0001', 1, 0x41, 'N')");
-            Sql("INSERT INTO PROFILE (PROFILEID, PROFILENAME) VALUES ('PR0931', 'Invoice'), ('PR0932', 'Memo')");
-            Sql("INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE) VALUES ('PP0931', 'Number', 'TEXT')");
-            Sql("INSERT INTO PROFILEPROPERTIES (PROFILEID, PROPERTYID, SEQUENCE) VALUES ('PR0931', 'PP0931', 1)");
-            Sql("INSERT INTO PROFILETEMPLATE (PROFTEMPID, PROFILEID, DEFAULTPROFILE) VALUES ('PT0931', 'PR0931', 1)");
+            Sql("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, FOLDERDELETEFLAG, PROFILEID) VALUES ('FD91000000', 'Invoices', '0', GETDATE(), GETDATE(), 'UR0001', 'N', 'PT9100')");
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, DOCUMENT, FILEDELETEFLAG) VALUES ('FL91000000', 'bill.txt', 'FD91000000', GETDATE(), GETDATE(), 'UR0001', 1, 0x41, 'N')");
+            Sql("INSERT INTO PROFILE (PROFILEID, PROFILENAME) VALUES ('PR9100', 'Invoice'), ('PR9101', 'Memo')");
+            Sql("INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE) VALUES ('PP9100', 'Number', 'TEXT')");
+            Sql("INSERT INTO PROFILEPROPERTIES (PROFILEID, PROPERTYID, SEQUENCE) VALUES ('PR9100', 'PP9100', 1)");
+            Sql("INSERT INTO PROFILETEMPLATE (PROFTEMPID, PROFILEID, DEFAULTPROFILE) VALUES ('PT9100', 'PR9100', 1)");
             string token = Token();
 
-            Assert.Contains("<StatusCode>0</StatusCode>", Post("SetDescription", "Desc", "March bill", "FFID", "FL00000931", "TokenID", token));
-            Assert.Contains("<StatusCode>0</StatusCode>", Post("SetDocNotes", "FFID", "FL00000931", "Notes", "paid", "TokenID", token));
-            string set = Post("SetProfile", "FFID", "FL00000931", "IndexValues", "<Indexes><Index>Number</Index><IndexValue>A-17</IndexValue></Indexes>",
+            Assert.Contains("<StatusCode>0</StatusCode>", Post("SetDescription", "Desc", "March bill", "FFID", "FL91000000", "TokenID", token));
+            Assert.Contains("<StatusCode>0</StatusCode>", Post("SetDocNotes", "FFID", "FL91000000", "Notes", "paid", "TokenID", token));
+            string set = Post("SetProfile", "FFID", "FL91000000", "IndexValues", "<Indexes><Index>Number</Index><IndexValue>A-17</IndexValue></Indexes>",
                 "ProfileName", "invoice", "TokenID", token);
             Assert.Contains("<StatusCode>0</StatusCode>", set);
             // a profile the folder does not offer is refused
             Assert.Contains("The passed profile is not allowed on specified file/folder",
-                Post("SetProfile", "FFID", "FL00000931", "ProfileName", "Memo", "TokenID", token));
+                Post("SetProfile", "FFID", "FL91000000", "ProfileName", "Memo", "TokenID", token));
 
-            string info = Get("DV_GetInfo?TokenID=" + token + "&FFID=FL00000931");
+            string info = Get("DV_GetInfo?TokenID=" + token + "&FFID=FL91000000");
             Assert.Contains("<StatusCode>0</StatusCode>", info);
             Assert.Contains("March bill", info);
             Assert.Contains("paid", info);
@@ -79,8 +82,8 @@ namespace EvlaVia.Tests
 
             // the mobile client sends the index values in its URL (XML: request validation is the pages' own, which is off)
             string values = System.Uri.EscapeDataString("<Indexes><Index>Number</Index><IndexValue>B-18</IndexValue></Indexes>");
-            Assert.Contains("<StatusCode>0</StatusCode>", Get("DV_UpdateProfile?TokenID=" + token + "&FFID=FL00000931&Profile=Invoice&IndexValue=" + values));
-            Assert.Contains("B-18", Get("DV_GetInfo?TokenID=" + token + "&FFID=FL00000931"));
+            Assert.Contains("<StatusCode>0</StatusCode>", Get("DV_UpdateProfile?TokenID=" + token + "&FFID=FL91000000&Profile=Invoice&IndexValue=" + values));
+            Assert.Contains("B-18", Get("DV_GetInfo?TokenID=" + token + "&FFID=FL91000000"));
         }
 
         [Fact]
@@ -100,11 +103,11 @@ namespace EvlaVia.Tests
         [Fact]
         public void BehindATokenTheApiListsAWorkflowRunsDocumentsStepsAndTheWorkList()
         {
-            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILEDELETEFLAG) VALUES ('FL00000941', 'order.pdf', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 'N'), ('FL00000942', 'terms.pdf', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 'N'), ('FL00000943', 'receipt.pdf', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 'N')");
-            Sql("INSERT INTO WFMASTER (WFID, WFNAME, WFDESC) VALUES ('WF00000941', 'Purchase', 'Approves orders')");
-            Sql("INSERT INTO WFINSTANCEMASTER (INSTANCEID, WFID, WFNAME_LOG, DOCIDS, INITIATEDATE, INITIATEDBY_LOG, PROCESSID, CURRENTSTEP, CURRENTSTEPNAME) VALUES (941, 'WF00000941', 'Purchase', 'FL00000941', GETDATE(), 'ADMIN', 9412, 'ST00000942', 'Sign')");
-            Sql("INSERT INTO WFINSTANCEDETAILS (PROCESSID, INSTANCEID, STEPID, STEPNAME_LOG, STEPINSTRUCTIONS_LOG, REFDOCSID_LOG, ASSIGNEDDATE, DUEDATE, PARTICIPANTLIST_LOG, NEXTPARTICIPANT) VALUES (9411, 941, 'ST00000941', 'Check', 'look at the order', 'FL00000942', GETDATE(), GETDATE(), 'UR0001', 'UR0001'), (9412, 941, 'ST00000942', 'Sign', 'sign the order', NULL, GETDATE(), GETDATE(), 'UR0001', 'UR0001')");
-            Sql("INSERT INTO WFUSERACTIONS (USERACTIONID, PROCESSID, ACTIONBY_LOG, ACTIONDATE, TRANSITIONNAME_LOG, COMMENTS, ATTACHDOCSID, STEPNAME) VALUES (9411, 9411, 'ADMIN', GETDATE(), 'Approve', 'fine', 'FL00000943', 'Check')");
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILEDELETEFLAG) VALUES ('FL92000001', 'order.pdf', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 'N'), ('FL92000002', 'terms.pdf', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 'N'), ('FL92000003', 'receipt.pdf', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 'N')");
+            Sql("INSERT INTO WFMASTER (WFID, WFNAME, WFDESC) VALUES ('WF92000001', 'Purchase', 'Approves orders')");
+            Sql("INSERT INTO WFINSTANCEMASTER (INSTANCEID, WFID, WFNAME_LOG, DOCIDS, INITIATEDATE, INITIATEDBY_LOG, PROCESSID, CURRENTSTEP, CURRENTSTEPNAME) VALUES (941, 'WF92000001', 'Purchase', 'FL92000001', GETDATE(), 'ADMIN', 9412, 'ST00000942', 'Sign')");
+            Sql("INSERT INTO WFINSTANCEDETAILS (PROCESSID, INSTANCEID, STEPID, STEPNAME_LOG, STEPINSTRUCTIONS_LOG, REFDOCSID_LOG, ASSIGNEDDATE, DUEDATE, PARTICIPANTLIST_LOG, NEXTPARTICIPANT) VALUES (9411, 941, 'ST00000941', 'Check', 'look at the order', 'FL92000002', GETDATE(), GETDATE(), 'UR0001', 'UR0001'), (9412, 941, 'ST00000942', 'Sign', 'sign the order', NULL, GETDATE(), GETDATE(), 'UR0001', 'UR0001')");
+            Sql("INSERT INTO WFUSERACTIONS (USERACTIONID, PROCESSID, ACTIONBY_LOG, ACTIONDATE, TRANSITIONNAME_LOG, COMMENTS, ATTACHDOCSID, STEPNAME) VALUES (9411, 9411, 'ADMIN', GETDATE(), 'Approve', 'fine', 'FL92000003', 'Check')");
 
             string docs = Get("GetWFDocListByInstanceID?TokenID=" + Token() + "&InstanceID=941");
             Assert.Contains("<StatusCode>0</StatusCode>", docs);
@@ -145,6 +148,25 @@ namespace EvlaVia.Tests
             // an empty file is not imported
             Assert.Contains("<StatusCode>1</StatusCode>", http.PostAsync(site.Url + "MelranexAPI/NewFile?TokenID=" + token + "&Name=empty.txt&ParentID=FD00000001" + rest,
                 Bytes("")).Result.Content.ReadAsStringAsync().Result);
+        }
+
+        [Fact]
+        public void BehindATokenTheApiListsTheItemsRelatedToAFileAndToAFolder()
+        {
+            Sql("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERDESC, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, FOLDERDELETEFLAG) VALUES ('FD93000000', 'Projects', 'the projects', '0', GETDATE(), GETDATE(), 'UR0001', 'N')");
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILEDELETEFLAG) VALUES ('FL93000001', 'plan.txt', 'the plan', 'FD93000000', GETDATE(), GETDATE(), 'UR0001', 'N'), ('FL93000002', 'gone.txt', '', 'FD93000000', GETDATE(), GETDATE(), 'UR0001', 'Y')");
+            // a relation is listed from either side; a deleted item is not listed
+            Sql("INSERT INTO FILEFOLDERRELATION (FID, FIDBELONGSTO) VALUES ('FL93000001', 'FD00000001'), ('FD93000000', 'FL93000001'), ('FL93000001', 'FL93000002')");
+            string token = Token();
+            string file = Get("GetFileRelations?TokenID=" + token + "&FileID=FL93000001");
+            Assert.Contains("<StatusCode>0</StatusCode>", file);
+            Assert.Contains("<FileID>FD00000001</FileID>", file);
+            Assert.Contains(@"<Location>Projects</Location>", file);
+            Assert.DoesNotContain("FL93000002", file);
+            string folder = Get("GetFolderRelations?TokenID=" + token + "&FolderID=FD93000000");
+            Assert.Contains("<FolderID>FL93000001</FolderID>", folder);
+            Assert.Contains(@"<Location>Projects\plan.txt</Location>", folder);
+            Assert.Contains("the plan", folder);
         }
     }
 }
