@@ -205,7 +205,7 @@ namespace DevExpress.Web
         }
     }
 
-    public class ListEditItemCollection : Collection<ListEditItem>
+    public partial class ListEditItemCollection : Collection<ListEditItem>
     {
         public ListEditItem Add(string text) { var i = new ListEditItem(text); Add(i); return i; }
         public ListEditItem Add(string text, object value) { var i = new ListEditItem(text, value); Add(i); return i; }
@@ -214,8 +214,8 @@ namespace DevExpress.Web
         public ListEditItem FindByText(string text) { return this.FirstOrDefault(i => i.Text == text); }
         public int IndexOfValue(object value) { var i = FindByValue(value); return i == null ? -1 : IndexOf(i); }
         public int IndexOfText(string text) { var i = FindByText(text); return i == null ? -1 : IndexOf(i); }
-        protected override void InsertItem(int index, ListEditItem item) { base.InsertItem(index, item); for (int k = 0; k < Count; k++) this[k].Index = k; }
-        protected override void RemoveItem(int index) { base.RemoveItem(index); for (int k = 0; k < Count; k++) this[k].Index = k; }
+        protected override void InsertItem(int index, ListEditItem item) { Touched = true; base.InsertItem(index, item); for (int k = 0; k < Count; k++) this[k].Index = k; }
+        protected override void RemoveItem(int index) { Touched = true; base.RemoveItem(index); for (int k = 0; k < Count; k++) this[k].Index = k; }
     }
 
     public class ListBoxColumnCollection : Collection<ListBoxColumn>
@@ -227,7 +227,7 @@ namespace DevExpress.Web
     public class ListBoxColumn { public ListBoxColumn() { } public ListBoxColumn(string fieldName) { FieldName = fieldName; } public ListBoxColumn(string fieldName, string caption) : this(fieldName) { Caption = caption; } public string FieldName { get; set; } public string Caption { get; set; } public Unit Width { get; set; } public bool Visible { get; set; } = true; }
 
     /// <summary>Base of the list editors: items (given, or made from a bound DataSource by TextField/ValueField).</summary>
-    public class ASPxListEdit : ASPxTextEdit
+    public partial class ASPxListEdit : ASPxTextEdit
     {
         public ASPxListEdit() : base(HtmlTextWriterTag.Select) { }
         public ListEditItemCollection Items { get; } = new ListEditItemCollection();
@@ -267,7 +267,7 @@ namespace DevExpress.Web
         }
         public ListEditItem SelectedItem
         {
-            get { int i = SelectedIndex; return i < 0 ? null : Items[i]; }
+            get { int i = SelectedIndex; return i < 0 ? KeptItem() : Items[i]; }
             set { Value = value?.Value; }
         }
         public override object Value
@@ -290,7 +290,7 @@ namespace DevExpress.Web
         }
         protected override void RenderContents(HtmlTextWriter writer)
         {
-            foreach (var i in Items)
+            foreach (var i in ShownItems)
             {
                 writer.AddAttribute(HtmlTextWriterAttribute.Value, Convert.ToString(i.Value));
                 if (Convert.ToString(i.Value) == Convert.ToString(Value)) writer.AddAttribute(HtmlTextWriterAttribute.Selected, "selected");
@@ -305,13 +305,14 @@ namespace DevExpress.Web
         {
             bool bound = DataSource != null || !string.IsNullOrEmpty(ValueField) || !string.IsNullOrEmpty(TextField);
             var items = bound ? new object[0] : Items.Select(i => (object)new object[] { i.Text, i.Value is DBNull ? null : i.Value, i.ImageUrl }).ToArray();
-            return new object[] { base.SaveViewState(), items };
+            return new object[] { base.SaveViewState(), items, SaveKept(bound) };
         }
         protected override void LoadViewState(object state)
         {
             var s = state as object[];
-            if (s == null || s.Length != 2 || !(s[1] is object[])) { base.LoadViewState(state); return; }
+            if (s == null || s.Length != 3 || !(s[1] is object[])) { base.LoadViewState(state); return; }
             base.LoadViewState(s[0]);
+            LoadKept((object[])s[2]);
             if (Items.Count > 0) return;
             foreach (object[] i in (object[])s[1]) Items.Add(new ListEditItem((string)i[0], i[1], (string)i[2]));
         }
@@ -329,7 +330,7 @@ namespace DevExpress.Web
         protected override void RenderContents(HtmlTextWriter writer)
         {
             if (DropDownStyle == DropDownStyle.DropDown) return;
-            if (Value != null && Convert.ToString(Value) != "" && Items.FindByValue(Value) == null)
+            if (Value != null && Convert.ToString(Value) != "" && Items.FindByValue(Value) == null && KeptItem() == null)
             {
                 writer.AddAttribute(HtmlTextWriterAttribute.Value, Convert.ToString(Value));
                 writer.AddAttribute(HtmlTextWriterAttribute.Selected, "selected");
