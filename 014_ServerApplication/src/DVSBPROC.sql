@@ -5232,6 +5232,8 @@ BEGIN
     END
     IF @FLAG = 7
         SELECT PROPERTYVALUE FROM PROPERTYVALUE WHERE PROPERTYID = @PFID ORDER BY PROPERTYVALUE
+END
+GO
 -- ==== 023 EvlaVia: procedures the web client calls (sections, counters, templates, external users, e-mail jobs) ====
 
 -- NewCabinet: a section of cabinet FID (name, description, colour number, place SECORDID; SECTYPE 0 for the files in
