@@ -165,5 +165,13 @@ namespace EvlaVia.Tests
             Assert.Contains("A Profile with same name already exists.", NewProfile("BRANCHES", "Branch"));
             Assert.Equal(1, System.Convert.ToInt32(Sql("SELECT COUNT(*) FROM PROFILE WHERE UPPER(PROFILENAME) = 'BRANCHES'")));
         }
+
+        [Fact]
+        public void TheSignInLoadsTheUsersApplicationRights()
+        {
+            Login("ADMIN");
+            // ProfileProperty enables its buttons by the user's right to create profiles and indexes (the administrators' group has every right)
+            Assert.Equal("true", Regex.Match(Get("ProfileProperty.aspx"), "\"id\":\"btnProfAdd\".*?\"enabled\":(\\w+)").Groups[1].Value);
+        }
     }
 }

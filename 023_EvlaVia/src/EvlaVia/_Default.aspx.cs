@@ -79,6 +79,7 @@ namespace EvlaVia
                 authentication.ColumnName = "AUTHENTICATION";
                 Session["dtUserSetting"] = dt;
                 Session["AppSetting"] = null;
+                clsAppSetting.ApplicationSetting.fillApplicationRight();   // the user's application rights, as DataCollect's sign-in loads them
                 Session["LOGINUID"] = ModMain.EncryptString(Convert.ToString(user["USERID"]), "");
                 Session["REDIRECTURL"] = external ? "External.aspx" : "Main.aspx";
                 using (var con = new SqlConnection(Common.GetConnStr()))
