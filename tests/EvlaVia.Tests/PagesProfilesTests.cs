@@ -9,7 +9,7 @@ namespace EvlaVia.Tests
     /// <summary>The profile pages over HTTP (issue 23): a profile and its index values set on a document through
     /// PropertyForm.aspx, a folder created with its index values through NewFolder.aspx, a document found by an index
     /// value through ProfileSearch.aspx, files imported with their indexes through ImportFileEx.aspx (one whose name the
-    /// folder holds going to unprocessedlist.aspx), and the rules the first two check
+    /// folder holds going to unprocessedlist.aspx, whose "New version" makes it the document's next version), and the rules the first two check
     /// (a required index left empty, a folder name taken in the same place).</summary>
     [Collection("site")]
     public class PagesProfilesTests
@@ -127,7 +127,7 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
-        public void FilesAreImportedWithTheirIndexesAndATakenNameGoesToTheUnprocessedList()
+        public void FilesAreImportedWithTheirIndexesAndATakenNameBecomesANewVersionThroughTheUnprocessedList()
         {
             // two files dropped for the import page (FileUpload.ashx), one named as the document the cabinet holds
             string dropped = Drop("receipt.txt", "paid in full") + "♠" + Drop("bill.txt", "a second bill");
@@ -139,7 +139,18 @@ namespace EvlaVia.Tests
             object id = Sql("SELECT FILEID FROM CONTAINER WHERE FILENAME = 'receipt.txt' AND FOLDERID = 'FD00000901'");
             Assert.Equal("Stark", Sql("SELECT PROPERTYVALUE FROM FILEPROPERTIES WHERE FILEID = '" + id + "' AND PROPERTYID = 'PR0092'"));
             Assert.Equal("1", Sql("SELECT COUNT(*) FROM CONTAINER WHERE FILENAME = 'bill.txt'").ToString());
-            Assert.Matches("data-field=\"NAME\">bill.txt<", Get("unprocessedlist.aspx?DEST=FD00000901&OPERATION=UPLOAD"));
+            string list = Get("unprocessedlist.aspx?DEST=FD00000901&OPERATION=UPLOAD");
+            Assert.Matches("data-field=\"NAME\">bill.txt<", list);
+
+            // OK with the list's choice "New version": the document keeps its id and takes the file as its next version
+            int versions = System.Convert.ToInt32(Sql("SELECT VERSIONS FROM CONTAINER WHERE FILEID = 'FL00000901'"));
+            string tick = Regex.Match(list, "name=\"([^\"]*chkTick)\"").Groups[1].Value, action = Regex.Match(list, "name=\"([^\"]*rdVersionTick)\"").Groups[1].Value;
+            var choice = new Dictionary<string, string> { { "__EVENTARGUMENT", "Performoverwrite" }, { tick, tick }, { action, "0" } };
+            Post("unprocessedlist.aspx?DEST=FD00000901&OPERATION=UPLOAD", list, choice);
+            Assert.Equal("1", Sql("SELECT COUNT(*) FROM CONTAINER WHERE FILENAME = 'bill.txt'").ToString());
+            Assert.Equal(versions + 1, System.Convert.ToInt32(Sql("SELECT VERSIONS FROM CONTAINER WHERE FILEID = 'FL00000901'")));
+            Assert.Equal("a second bill", System.Text.Encoding.UTF8.GetString((byte[])Sql("SELECT DOCUMENT FROM CONTAINER WHERE FILEID = 'FL00000901'")));
+            Assert.Equal(versions.ToString(), Sql("SELECT COUNT(*) FROM FILEVERSION WHERE FILEID LIKE 'FL00000901%'").ToString());
         }
 
         /// <summary>A file as the explorer's drag-and-drop hands it on: "name|kept path|id".</summary>
