@@ -73,14 +73,14 @@ Public Class SylaLinTests
     End Sub
 
     ' The page ticked in the thumbnails is edited by the ribbon's image tools: negated (kept as the page's next file),
-    ' then made grey, then black-and-white.
+    ' then made grey, then black-and-white; in page view the document buttons go from document to document.
     <Fact>
     Public Sub TheImageToolsEditTheSelectedPage()
-        ScannerFolder(1)
+        ScannerFolder(3)
         DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
         JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
         Dim nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
-        Dim before As String = Nothing, negated As String = Nothing, colours As New List(Of String), thumbCyan As Boolean
+        Dim before As String = Nothing, negated As String = Nothing, colours As New List(Of String), thumbCyan As Boolean, docs As New List(Of String)
         Using b As New Boxes
             b.On(Of frmdialogscan)(Sub(d) CType(GetType(frmdialogscan).GetProperty("btnScanMore", nf).GetValue(d), DevExpress.XtraEditors.SimpleButton).PerformClick())
             b.On(Of frmgdpict_scanner)(Sub(f)
@@ -115,6 +115,14 @@ Public Class SylaLinTests
                                                Dim c As Drawing.Color = square()
                                                colours.Add(If(c.R = c.G AndAlso c.G = c.B, "grey " & If(c.R = 0 OrElse c.R = 255, "black or white", "shade"), c.Name))
                                            Next
+                                           ' the page shown in page view, whose next and previous document buttons go to the second document and back
+                                           Dim shownPage = CType(thumb.Tag, DVImageViewer.DVViewer.PageDetails)
+                                           viewer.SetPageFocus(shownPage.DocId, shownPage.PageId)
+                                           item("tbtnPageView").PerformClick()
+                                           For Each nav As String In {"tbtnNextDoc", "tbtnPrevDoc"}
+                                               item(nav).PerformClick()
+                                               docs.Add(item("bstDoc").Caption)
+                                           Next
                                            f.Close()
                                        End Sub)
             MainModule.Main()
@@ -124,6 +132,7 @@ Public Class SylaLinTests
         ' red turned cyan, then a shade of grey, then black or white
         Assert.Equal({"ff00ffff", "grey shade", "grey black or white"}, colours.ToArray)
         Assert.True(thumbCyan)
+        Assert.Equal({"Document 2/2", "Document 1/2"}, docs.ToArray)
     End Sub
 
     ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page. The

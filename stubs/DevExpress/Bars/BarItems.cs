@@ -268,7 +268,7 @@ namespace DevExpress.XtraBars
         object value; DevExpress.XtraEditors.Repository.RepositoryItem edit;
         public BarEditItem() { }
         public BarEditItem(BarManager manager, DevExpress.XtraEditors.Repository.RepositoryItem edit) { Manager = manager; Edit = edit; }
-        public DevExpress.XtraEditors.Repository.RepositoryItem Edit { get => edit; set { edit = value; foreach (var v in views.ToArray()) v.Owner?.Items.Remove(v); } }
+        public DevExpress.XtraEditors.Repository.RepositoryItem Edit { get => edit; set { edit = value; foreach (var v in views.ToArray()) { v.Owner?.Items.Remove(v); v.Dispose(); } } }
         public object EditValue
         {
             get => value;
