@@ -485,12 +485,14 @@ GO
 -- ==== clsFileStream (004; 005, 022, 025, 038) and the downloads of 002, 009, 040, 042, 052 ====
 
 -- The stored size of a document: INIT 0 a file's DOCUMENT in CONTAINER, 1 a file version's in FILEVERSION; 2 (a
--- workflow document) has no stored content here: 0.
+-- workflow document) has no stored content here: 0. INIT 3, 4, 5 the same read from the check-out list (the web
+-- client's editor): a file's copy kept in CHECKOUTFILELIST, else its DOCUMENT.
 CREATE FUNCTION DBO.GET_FILESIZE (@INIT CHAR(1), @FID VARCHAR(20))
 RETURNS BIGINT
 AS
 BEGIN
-    IF @INIT = '1' RETURN ISNULL((SELECT DATALENGTH(DOCUMENT) FROM FILEVERSION WHERE FILEID = @FID), 0)
+    IF @INIT = '3' RETURN ISNULL((SELECT DATALENGTH(ISNULL((SELECT MAX(DOCUMENT) FROM CHECKOUTFILELIST WHERE FILEID = @FID), DOCUMENT)) FROM CONTAINER WHERE FILEID = @FID), 0)
+    IF @INIT = '1' OR @INIT = '4' RETURN ISNULL((SELECT DATALENGTH(DOCUMENT) FROM FILEVERSION WHERE FILEID = @FID), 0)
     RETURN ISNULL((SELECT DATALENGTH(DOCUMENT) FROM CONTAINER WHERE FILEID = @FID AND @INIT = '0'), 0)
 END
 GO

@@ -8,7 +8,8 @@ using Xunit;
 namespace EvlaVia.Tests
 {
     /// <summary>EditDocument over HTTP (issue 23): a text document opened in the rich-text editor stand-in, changed and
-    /// saved through the ribbon's save (callbackMain1 SAVE_RTF), then downloaded with the new text.</summary>
+    /// saved through the ribbon's save (callbackMain1 SAVE_RTF), then downloaded and opened again with the new text (the editor
+    /// reads it from the check-out list: READFROMFILESTREAM INIT 9 and GET_FILESIZE '3').</summary>
     [Collection("site")]
     public class PagesDocumentsTests
     {
@@ -42,11 +43,13 @@ namespace EvlaVia.Tests
             string page = "EditDocument.aspx?MODE=E&DOCTYPE=RTF&FILEID=" + id + "&FILENAME=memo.txt";
             string form = http.GetStringAsync(site.Url + page).Result;
             Assert.Contains("data-name=\"SAVE\"", form);
+            Assert.Contains(">first line</textarea>", form);
             string answer = Post(page, form, new Dictionary<string, string> { { "__EVENTTARGET", "callbackMain1" }, { "__EVENTARGUMENT", "SAVE_RTF" },
                 { "rtfViewer$Text", "first line\nsecond line" }, { "rtfViewer$Id", Field(form, "rtfViewer$Id") }, { "rtfViewer$Fmt", Field(form, "rtfViewer$Fmt") },
                 { "hdnFILEID", id }, { "hdnFILENAME", "memo.txt" }, { "hdnMODE", "E" } });
             Assert.DoesNotMatch("alert\\(", answer);
             Assert.Equal("first line\nsecond line", http.GetStringAsync(site.Url + "DownloadFile.aspx?FLID=" + id + "&EVENT=3").Result);
+            Assert.Contains(">first line\nsecond line</textarea>", http.GetStringAsync(site.Url + page).Result);
         }
     }
 }
