@@ -14,7 +14,7 @@ namespace DevExpress.Web
         object[] savedColumns;
         /// <summary>The page's handler that hands the grid its data (the grid binds itself only when it has one).</summary>
         public new event EventHandler DataBinding { add { handsData = true; base.DataBinding += value; } remove { base.DataBinding -= value; } }
-        protected override void OnDataBinding(EventArgs e) { boundThisRequest = true; base.OnDataBinding(e); }
+        protected override void OnDataBinding(EventArgs e) { boundThisRequest = boundNow = true; base.OnDataBinding(e); }   // an empty grid asked for its rows while binding binds no second time
         // The grid's overrides in one place: the edit form's command and editing row (Grid.cs), the focused row and the
         // binding in a post-back (ClientApi.cs), the kept columns (here).
         protected override void OnInit(EventArgs e) { base.OnInit(e); CustomCallback += EditCommand; TakeFocusedRow(); }

@@ -51,5 +51,20 @@ namespace EvlaVia.Tests
             Assert.Equal("first line\nsecond line", http.GetStringAsync(site.Url + "DownloadFile.aspx?FLID=" + id + "&EVENT=3").Result);
             Assert.Contains(">first line\nsecond line</textarea>", http.GetStringAsync(site.Url + page).Result);
         }
+
+        /// <summary>DocumentBrowser: opening a cabinet lists its files under the type filter "All files" (*.*); the PDF
+        /// filter (Common.getOpenvaultFilter's extension lists) leaves the text file out.</summary>
+        [Fact]
+        public void TheBrowserListsACabinetsFilesByType()
+        {
+            string page = "DocumentBrowser.aspx?openmode=2";
+            string form = http.GetStringAsync(site.Url + page).Result;
+            Assert.Contains("<option value=\".pdf\"", form);
+            string cabinet = Post(page, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "ExpandGrid##FD00000001##Contracts####*.*" }, { "ddlFilter", "*.*" } });
+            Assert.Contains("offer.txt", cabinet);
+            string pdf = Post(page, cabinet, new Dictionary<string, string> { { "__EVENTARGUMENT", "Filter" }, { "ddlFilter", ".pdf" } });
+            Assert.DoesNotContain("offer.txt", pdf);
+            Assert.DoesNotMatch("alert\\(", pdf);
+        }
     }
 }

@@ -472,12 +472,19 @@ namespace EvlaVia
             }
         }
 
-        /// <summary>The repository browser's filter list (id, name) for the given filter kind.</summary>
+        /// <summary>The repository browser's type filter (ID: the extensions its names are filtered by, comma-separated, "*.*"
+        /// for every name; NAME: the caption) as openvault's list: filter 0 all kinds, 1 images, 2 PDF, 3 the other documents.</summary>
         public static DataTable getOpenvaultFilter(short filter)
         {
+            string[] exts = { "*.*", "", ".txt", ".pdf", ".bmp,.gif,.jpg,.jpeg,.png,.ico,.tif,.tiff", ".doc,.xls,.ppt,.rtf,.docx,.xlsx,.pptx", ".msg,.eml", ".htm,.html,.mht,.mhtml" };
+            string[] names = { "All Files (*.*)", "All Documents", "Text Files (*.txt)", "PDF Files (*.pdf)", "Image Files", "Office Documents", "E-mails (*.msg, *.eml)", "Web Pages" };
+            exts[(int)openvaultfilter.ALL] = string.Join(",", exts.Skip(2));
             var dt = new DataTable();
             dt.Columns.Add("ID"); dt.Columns.Add("NAME");
-            foreach (openvaultfilter f in Enum.GetValues(typeof(openvaultfilter))) dt.Rows.Add(((int)f).ToString(), f.ToString());
+            foreach (openvaultfilter f in Enum.GetValues(typeof(openvaultfilter)))
+                if (filter == 0 || (filter == 1 && f == openvaultfilter.IMAGE) || (filter == 2 && f == openvaultfilter.PDF)
+                    || (filter == 3 && (f == openvaultfilter.TEXT || f == openvaultfilter.DOCS || f == openvaultfilter.EMAIL || f == openvaultfilter.WEB)))
+                    dt.Rows.Add(exts[(int)f], names[(int)f]);
             return dt;
         }
         #endregion
