@@ -66,5 +66,38 @@ namespace EvlaVia.Tests
             Assert.DoesNotContain("offer.txt", pdf);
             Assert.DoesNotMatch("alert\\(", pdf);
         }
+
+        object Sql(string sql)
+        {
+            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
+            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
+            {
+                c.Open();
+                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
+            }
+        }
+
+        /// <summary>VersionNote: a version's note shown and stored (Mode U); the version made current with a note (Mode MC):
+        /// the file holds the version's content and the note.</summary>
+        [Fact]
+        public void AVersionsNoteIsStoredAndTheVersionMadeCurrent()
+        {
+            var upload = new MultipartFormDataContent();
+            upload.Add(new ByteArrayContent(Encoding.UTF8.GetBytes("v2")), "file", "draft.txt");
+            string id = http.PostAsync(site.Url + "UploadFile.aspx?FolderID=FD00000001", upload).Result.Content.ReadAsStringAsync().Result.Trim();
+            Sql("UPDATE CONTAINER SET VERSIONS = 2 WHERE FILEID = '" + id + "'");
+            Sql("INSERT INTO FILEVERSION (FILEID, VERSION, DOCUMENT, VERSIONNOTE) VALUES ('" + id + "00001', 1, 0x7631, 'first draft')");
+
+            string page = "VersionNote.aspx?FID=" + id + "00001&Mode=";
+            string form = http.GetStringAsync(site.Url + page + "U").Result;
+            Assert.Contains("first draft</textarea>", form);
+            Post(page + "U", form, new Dictionary<string, string> { { "TxtNotes", "checked draft" }, { "BtnSave", "Save" } });
+            Assert.Equal("checked draft", Sql("SELECT VERSIONNOTE FROM FILEVERSION WHERE FILEID = '" + id + "00001'"));
+
+            form = http.GetStringAsync(site.Url + page + "MC").Result;
+            Assert.DoesNotMatch("alert\\(", Post(page + "MC", form, new Dictionary<string, string> { { "TxtNotes", "back to the draft" }, { "BtnSave", "Save" }, { "cmbIcon", "-1" } }));
+            Assert.Equal("back to the draft", Sql("SELECT VERSIONNOTE FROM CONTAINER WHERE FILEID = '" + id + "'"));
+            Assert.Equal("v1", http.GetStringAsync(site.Url + "DownloadFile.aspx?FLID=" + id + "&EVENT=3").Result);
+        }
     }
 }
