@@ -16,7 +16,7 @@ namespace DevExpress.Web
         public new event EventHandler DataBinding { add { handsData = true; base.DataBinding += value; } remove { base.DataBinding -= value; } }
         protected override void OnDataBinding(EventArgs e)
         {
-            boundThisRequest = true;
+            boundThisRequest = boundNow = true;   // an empty grid asked for its rows while binding binds no second time
             // a page that binds its grid again on a post-back without making its columns finds the kept ones (as its
             // handlers' column templates expect them)
             if (savedColumns != null && Columns.Count == 0) RestoreColumns();
