@@ -1904,3 +1904,14 @@ CREATE TABLE SIGNATURE (
     FINALIMAGE VARBINARY(MAX) NULL
 )
 GO
+-- 014 frmAddProperties: the saved connection (DSNCONNECTIONDATA) an index from an outside query was made with.
+ALTER TABLE EXTERNAL_PROPERTIES ADD DSNNAME NVARCHAR(255) NULL
+GO
+-- 015 tortaDex: the workflow's files kept under Docs\WF (PHYSICALPATH below it), whose content the database update
+-- moves into DOCUMENT as it does with CONTAINER's.
+CREATE TABLE WATCHFILEFOLDERSTRUCTURE (
+    FFID VARCHAR(15) NOT NULL PRIMARY KEY,
+    PHYSICALPATH NVARCHAR(MAX) NULL,
+    DOCUMENT VARBINARY(MAX) NULL
+)
+GO
