@@ -100,6 +100,15 @@ Public Class ProfilePropertyTests
         Dim copied As DataRow() = p.dsFl_Prof.Tables("PROPERTIES").Select("DOCID='/tmp/b.pdf'")
         Assert.Equal({"INV-0002", ""}, copied.Select(Function(r) r("PROPERTYVALUE").ToString).ToArray)
     End Sub
+
+    ' A file renamed by its index values is marked accessed, so the Recent Files list (My Workspace) shows it.
+    <Fact>
+    Public Sub MarksARenamedFileAsRecentlyAccessed()
+        Dim p As PP = Open("FL00000002")
+        SqlServerFixture.Scalar("UPDATE CONTAINER SET FILEACCESSEDDATE=NULL WHERE FILEID='FL00000002'")
+        p.UpdateRecentAccessed("FL00000002")
+        Assert.IsType(Of DateTime)(SqlServerFixture.Scalar("SELECT FILEACCESSEDDATE FROM CONTAINER WHERE FILEID='FL00000002'"))
+    End Sub
 End Class
 
 ' Profile Invoice (Number: required, unique, mask INV-0000; Customer) with two files, and the client's registry
