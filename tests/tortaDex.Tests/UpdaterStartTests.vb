@@ -18,6 +18,11 @@ End Class
 Public Class UpdaterStartTests
     Private Shared ReadOnly M As Type = Type.GetType("tortaDex.mainMod, tortaDex", True)
     Private Shared ReadOnly LogFile As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Melranex", "Update_Log.log")
+    Private ReadOnly fx As SqlServerFixture
+
+    Public Sub New(fx As SqlServerFixture)
+        Me.fx = fx
+    End Sub
 
     <Fact>
     Public Sub StartOnADatabaseAtTheCurrentReleaseUpdatesNothing()
@@ -32,5 +37,31 @@ Public Class UpdaterStartTests
         Assert.Contains(log, Function(l) l.EndsWith("Database version 17.0, latest 17.0"))
         Assert.DoesNotContain(log, Function(l) l.Contains("Begin Transaction"))
         Assert.Equal("17.0", CStr(SqlServerFixture.Scalar("SELECT DBVERSION FROM SETTING WHERE SR_NO = 1")))
+    End Sub
+
+    ' An update resumed at its last step moves each file kept under Docs (its folders' ids, then its own) into the
+    ' database.
+    <Fact>
+    Public Sub AResumedUpdateMovesTheDocumentsIntoTheDatabase()
+        Dim docs As String = Path.Combine(Path.GetTempPath(), "tdx" & Guid.NewGuid.ToString("N").Substring(0, 8))
+        Directory.CreateDirectory(Path.Combine(docs, "Docs", "FD00000901"))
+        File.WriteAllText(Path.Combine(docs, "Docs", "FD00000901", "FL00000901.txt"), "moved")
+        SqlServerFixture.Scalar("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERDELETEFLAG) VALUES ('FD00000901', 'Cabinet', NULL, 'N');" &
+                                "INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, VERSIONS) VALUES ('FL00000901', 'a.txt', 'FD00000901', 1)")
+        For Each v In {({"DocsLocation", docs}), ({"UpdateStep", "6"}), ({"LastProcessedID", ""})}
+            fx.SetRegistry(Registry.LocalMachine, "Software\Melranex\DVSB\Server", v(0), v(1))
+        Next
+        Dim conn As New SqlConnection(SqlServerFixture.ConnectionString)
+        conn.Open()
+        M.GetField("conn").SetValue(Nothing, conn)
+        Dim f As New Global.tortaDex.frmUpdateStatus
+        f.Show()
+        Dim until As Date = Now.AddSeconds(60)
+        Do While Now < until AndAlso CStr(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("LastProcessedID")) <> "WF"
+            System.Windows.Forms.Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Loop
+        Assert.Equal("moved", Text.Encoding.ASCII.GetString(CType(SqlServerFixture.Scalar("SELECT DOCUMENT FROM CONTAINER WHERE FILEID = 'FL00000901'"), Byte())))
+        f.Close()
     End Sub
 End Class
