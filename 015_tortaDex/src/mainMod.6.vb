@@ -100,7 +100,7 @@ Partial Module mainMod
     End Function
 
     ''' <summary>Runs a procedure on conn; the lists are read by index (names without @, values, directions, the
-    ''' bytes and the SqlDbType and size of each).</summary>
+    ''' bytes and the SqlDbType and size of each). The output parameters' values are added to bytes, in order.</summary>
     Public Sub storeProcedureNonQuery(ByVal proName As String, ByVal parameter As ArrayList, ByVal paraValue As ArrayList, ByVal direction As ArrayList, ByVal bytes As ArrayList, ByVal paramType As ArrayList, ByVal paramSize As ArrayList)
         Using cmd As New SqlCommand(proName, conn) With {.CommandType = CommandType.StoredProcedure, .CommandTimeout = 0}
             For i As Integer = 0 To parameter.Count - 1
@@ -109,6 +109,9 @@ Partial Module mainMod
                 cmd.Parameters.Add(p)
             Next
             cmd.ExecuteNonQuery()
+            For Each p As SqlParameter In cmd.Parameters
+                If p.Direction <> ParameterDirection.Input AndAlso bytes IsNot Nothing Then bytes.Add(p.Value)
+            Next
         End Using
     End Sub
 

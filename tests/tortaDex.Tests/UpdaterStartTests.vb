@@ -57,10 +57,13 @@ Public Class UpdaterStartTests
         Dim f As New Global.tortaDex.frmUpdateStatus
         f.Show()
         Dim until As Date = Now.AddSeconds(60)
-        Do While Now < until AndAlso CStr(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("LastProcessedID")) <> "WF"
+        Dim version As Object = SqlServerFixture.Scalar("SELECT DBVERSION FROM SETTING WHERE SR_NO = 1")
+        ' the step ends by marking the database at the release that brought it (5.0.0930)
+        Do While Now < until AndAlso CStr(SqlServerFixture.Scalar("SELECT DBVERSION FROM SETTING WHERE SR_NO = 1")) <> "5.0.0930"
             System.Windows.Forms.Application.DoEvents()
             Threading.Thread.Sleep(50)
         Loop
+        SqlServerFixture.Scalar("UPDATE SETTING SET DBVERSION = @p0 WHERE SR_NO = 1", version)
         Assert.Equal("moved", Text.Encoding.ASCII.GetString(CType(SqlServerFixture.Scalar("SELECT DOCUMENT FROM CONTAINER WHERE FILEID = 'FL00000901'"), Byte())))
         f.Close()
     End Sub
