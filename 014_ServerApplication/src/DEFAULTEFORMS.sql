@@ -109,3 +109,7 @@ GO
 -- show "too large to preview"); 30 MB, the site's upload limit.
 INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('MAXPDFSIZEWEBPREVIEW', '31457280')
 GO
+-- 023 (Default.aspx, the REST API's logins): the administrator may enter the web client; nothing in the suite's
+-- user editors sets USERMASTER.ALLOWWEBACCESS, so without it no one could sign in to a new repository's web client.
+UPDATE USERMASTER SET ALLOWWEBACCESS = 1 WHERE USERID = 'UR0001'
+GO

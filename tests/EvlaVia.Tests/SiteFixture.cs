@@ -9,8 +9,8 @@ using Xunit;
 namespace EvlaVia.Tests
 {
     /// <summary>Deploys and starts the site on free ports through scripts/website.sh (its own SQL Server stand-in and
-    /// data folder), then adds the rows the tests read: web access for the administrator, a user with a stored
-    /// password, a cabinet with a file ("hello"), and the test hook ApiToken.ashx.</summary>
+    /// data folder), then adds the rows the tests read: a user with a stored password, a cabinet with a file ("hello"),
+    /// and the test hook ApiToken.ashx. The administrator's web access is a new database's own (DEFAULTEFORMS.sql).</summary>
     public sealed class SiteFixture : IDisposable
     {
         public readonly string Url;
@@ -34,7 +34,6 @@ namespace EvlaVia.Tests
             {
                 c.Open();
                 foreach (string sql in new[] {
-                    "UPDATE USERMASTER SET ALLOWWEBACCESS = 1 WHERE USERID = 'UR0001'",
                     "INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) VALUES ('UR0002', 'CLERK', 'stored-password', 'N', 1, 0, 0, 0, 1)",
                     "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERDESC, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('FD00000001', 'Contracts', 'Cabinet of contracts', '0', GETDATE(), GETDATE(), 'UR0001', 1, 1, 'N')",
                     "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000001', 'offer.txt', 'Offer', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x68656C6C6F, 'N')",
