@@ -13,6 +13,7 @@
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>Explorer</title><link rel="stylesheet" href="css/site.css" /><script src="js/Main.js"></script></head>
 <body>
+<script src="js/MainMenus.js"></script>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" EnablePageMethods="true" />
   <asp:HiddenField ID="HdnImportToFolderID" runat="server" />
@@ -35,7 +36,7 @@
   <dx:ASPxPanel ID="ASPxPanel1" runat="server" />
   <asp:UpdatePanel ID="UPToolbar" runat="server" UpdateMode="Conditional" OnUnload="UPToolbar_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <asp:ImageButton ID="ImageButton1" runat="server" ImageUrl="~/images/blank.png" />
-  <dx:ASPxMenu ID="ToolbarMain" runat="server" OnItemClick="ToolbarMain_ItemClick"><Items><dx:MenuItem Name="TINew" Text="New"><Items><dx:MenuItem Name="TIEForms" Text="E-forms" /></Items></dx:MenuItem><dx:MenuItem Name="TITasks" Text="Tasks" NavigateUrl="TaskMain.aspx" /><dx:MenuItem Name="TIAdmin" Text="Admin"><Items><dx:MenuItem Name="TIEforms" Text="E-forms" /><dx:MenuItem Name="TIEmailSender" Text="Email sender" /></Items></dx:MenuItem><dx:MenuItem Name="abttitle" Text="Reports" /><dx:MenuItem Name="TIReport" Text="Report" /><dx:MenuItem Name="TIReportCount" Text="Report count" /><dx:MenuItem Name="TIReportList" Text="Report list" /><dx:MenuItem Name="TICFindDuplicate" Text="Find duplicates" /><dx:MenuItem Name="TIRecycleBin" Text="Recycle bin" /></Items></dx:ASPxMenu>
+  <dx:ASPxMenu ID="ToolbarMain" runat="server" OnItemClick="ToolbarMain_ItemClick" ClientSideEvents-ItemClick="OnMainMenuItemClick"><Items><dx:MenuItem Name="TIHome" Text="Home" /><dx:MenuItem Name="TIRefresh" Text="Refresh" /><dx:MenuItem Name="TINew" Text="New"><Items><dx:MenuItem Name="TINewCabinet" Text="Cabinet" /><dx:MenuItem Name="TINewFolder" Text="Folder" /><dx:MenuItem Name="TIEForms" Text="E-forms" /></Items></dx:MenuItem><dx:MenuItem Name="TINewRecord" Text="New record" /><dx:MenuItem Name="TIImport" Text="Import"><Items><dx:MenuItem Name="TIImportFile" Text="Files" /><dx:MenuItem Name="TIUploadFile" Text="Upload" /></Items></dx:MenuItem><dx:MenuItem Name="TIScan" Text="Scanned files" /><dx:MenuItem Name="TIDownload" Text="Download" /><dx:MenuItem Name="TIDelete" Text="Delete" /><dx:MenuItem Name="TITasks" Text="Tasks" NavigateUrl="TaskMain.aspx" /><dx:MenuItem Name="TIAdmin" Text="Admin"><Items><dx:MenuItem Name="TIEforms" Text="E-forms" /><dx:MenuItem Name="TIEmailSender" Text="Email sender" /></Items></dx:MenuItem><dx:MenuItem Name="abttitle" Text="Reports" /><dx:MenuItem Name="TIReport" Text="Report" /><dx:MenuItem Name="TIReportCount" Text="Report count" /><dx:MenuItem Name="TIReportList" Text="Report list" /><dx:MenuItem Name="TICFindDuplicate" Text="Find duplicates" /><dx:MenuItem Name="TIRecycleBin" Text="Recycle bin" /></Items></dx:ASPxMenu>
   <asp:UpdatePanel ID="UPBTNFOLDERSEARCH" runat="server" UpdateMode="Conditional" OnUnload="UPBTNFOLDERSEARCH_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxButtonEdit ID="btnFolderSearch_1" runat="server" />
   <dx:ASPxButtonEdit ID="btnFolderSearch_2" runat="server" />
@@ -56,8 +57,8 @@
   <dx:ASPxButtonEdit ID="btnSearchMain_new2" runat="server" />
   <dx:ASPxButton ID="btnSearchOptions" runat="server" />
   <table><tr><td id="searchsep" runat="server"></td></tr></table>
-  <dx:ASPxButton ID="btnAdvanceSearch" runat="server" />
-  <dx:ASPxButton ID="btnProfileSearch" runat="server" />
+  <dx:ASPxButton ID="btnAdvanceSearch" runat="server" Text="Advanced search" AutoPostBack="false" ClientSideEvents-Click="OnAdvanceSearchClick" />
+  <dx:ASPxButton ID="btnProfileSearch" runat="server" Text="Profile search" AutoPostBack="false" ClientSideEvents-Click="OnProfileSearchClick" />
   <dx:ASPxMenu ID="mnuReport" runat="server"><Items><dx:MenuItem Name="abttitleparticipated" Text="Participated" /><dx:MenuItem Name="PReport1" Text="Report 1" /><dx:MenuItem Name="PReport2" Text="Report 2" /><dx:MenuItem Name="PReport3" Text="Report 3" /></Items></dx:ASPxMenu>
   <asp:HiddenField ID="hdnfldsearchin" runat="server" />
   <dx:ASPxLabel ID="lblSearchIn" runat="server" />
@@ -106,12 +107,12 @@
   <dx:ASPxLabel ID="stbarLic" runat="server" />
   <dx:ASPxLabel ID="stbarUser" runat="server" />
   <dx:ASPxCallbackPanel ID="cbPnlMenu" runat="server" />
-  <dx:ASPxPopupMenu ID="ContextMenuMainGrid" runat="server"><Items><dx:MenuItem Name="DocumentStatus" Text="Status"><Items><dx:MenuItem Name="Clear Status" Text="Clear Status" /></Items></dx:MenuItem><dx:MenuItem Name="EmailTemplate" Text="Email template" /></Items></dx:ASPxPopupMenu>
+  <dx:ASPxPopupMenu ID="ContextMenuMainGrid" runat="server" ClientSideEvents-ItemClick="OnMainMenuItemClick"><Items><dx:MenuItem Name="Properties" Text="Properties" /><dx:MenuItem Name="Profile" Text="Profile" /><dx:MenuItem Name="Rename" Text="Rename" /><dx:MenuItem Name="Security" Text="Security" /><dx:MenuItem Name="Relation" Text="Relations" /><dx:MenuItem Name="Ownership" Text="Ownership" /><dx:MenuItem Name="ChangeOwner" Text="Change owner" /><dx:MenuItem Name="NewVersion" Text="New version" /><dx:MenuItem Name="Versions" Text="Versions" /><dx:MenuItem Name="Notes" Text="Notes" /><dx:MenuItem Name="Task" Text="Task" /><dx:MenuItem Name="QuickEmail" Text="E-mail" /><dx:MenuItem Name="TIDownload" Text="Download" /><dx:MenuItem Name="TIDelete" Text="Delete" /><dx:MenuItem Name="DocumentStatus" Text="Status"><Items><dx:MenuItem Name="Clear Status" Text="Clear Status" /></Items></dx:MenuItem><dx:MenuItem Name="EmailTemplate" Text="Email template" /></Items></dx:ASPxPopupMenu>
   <dx:ASPxPopupMenu ID="ContextMenuWFGrid" runat="server" />
   <dx:ASPxPopupMenu ID="MnuWFAttachement" runat="server" />
   <dx:ASPxPopupMenu ID="ContextMenuShareLink" runat="server" />
   <asp:UpdatePanel ID="uptMenuGrid" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-  <dx:ASPxPopupMenu ID="ContextMenuEmptyGrid" runat="server" />
+  <dx:ASPxPopupMenu ID="ContextMenuEmptyGrid" runat="server" ClientSideEvents-ItemClick="OnMainMenuItemClick"><Items><dx:MenuItem Name="TINewFolder" Text="New folder" /><dx:MenuItem Name="TIImportFile" Text="Import" /><dx:MenuItem Name="Properties" Text="Properties" /><dx:MenuItem Name="Rename" Text="Rename" /><dx:MenuItem Name="Security" Text="Security" /><dx:MenuItem Name="Ownership" Text="Ownership" /><dx:MenuItem Name="TIDelete" Text="Delete" /></Items></dx:ASPxPopupMenu>
   <dx:ASPxPopupMenu ID="ContextMenuColHeader" runat="server" />
   <dx:ASPxPopupMenu ID="ContextMenuSearch" runat="server" />
   <dx:ASPxPopupControl ID="GeneralWindow" runat="server" />

@@ -1,0 +1,91 @@
+// The explorer's (Main.aspx) toolbar and menus in their plainest form: each item opens its page, with the query string
+// the page reads, in the popup Main declares for it (GeneralWindow, or GeneralWindowNoRefresh for the workflow pages),
+// for the folder focused in the tree (TreeMain) or the item focused in the grid (GrdMain); and the functions the pages
+// call on the explorer around them (parent.update_folder, parent.Renam_Close, parent.RefreshGrid ...).
+function mnuTreeID() { var k = document.getElementById('TreeMain_FK'); return k && k.value ? k.value.split('|')[0] : ''; }
+function mnuRow() { return document.querySelector('#GrdMain tr.dxgvFocusedRow'); }
+function mnuCell(field) { var r = mnuRow(), c = r && r.querySelector('td[data-field="' + field + '"]'); return c ? c.textContent : ''; }
+function mnuRowID() { return mnuCell('PATH').split('\\').pop(); }
+// the grid's focused item, else the tree's folder (and whether it was picked in the grid: Rename reads it)
+function mnuItem() { var id = mnuRowID(); return id ? { id: id, name: mnuCell('NAME'), grid: true } : { id: mnuTreeID(), name: mnuTreeName(), grid: false }; }
+function mnuTreeName() { var a = document.querySelector('#TreeMain li.dxtlFocusedNode > a'); return a ? a.textContent : ''; }
+function mnuOpen(url, header, win) {
+  var w = window[win || 'GeneralWindow'];
+  if (!w || !w.SetContentUrl) { window.open(url, '_blank'); return; }
+  w.SetHeaderText(header || '');
+  var e = w.GetMainElement();
+  w.SetContentUrl(url); w.Show();
+  if (!e.querySelector('.mnuClose')) { var x = document.createElement('a'); x.href = '#'; x.className = 'mnuClose'; x.textContent = '\u2715'; x.style.cssText = 'float:right;padding:2px 8px'; x.onclick = function () { w.Hide(); return false; }; e.insertBefore(x, e.firstChild); }
+}
+function mnuNeed(id, what) { if (!id) alert('Select ' + (what || 'a folder or file') + ' first.'); return !!id; }
+
+// ToolbarMain (ClientSideEvents ItemClick), ContextMenuMainGrid (a grid row) and ContextMenuEmptyGrid (the tree's folder)
+function OnMainMenuItemClick(s, e) {
+  var n = e.item.name, it = mnuItem(), fd = mnuTreeID(), q = encodeURIComponent;
+  if (s && s.name != 'ToolbarMain' && s.name != 'ContextMenuMainGrid') it = { id: fd, name: mnuTreeName(), grid: false };
+  mnuHideMenus();
+  switch (n) {
+    case 'TIHome': location.href = 'Main.aspx'; break;
+    case 'TIRefresh': __doPostBack('', 'FillGrid_EXPLORERMODE##'); break;
+    case 'TINewCabinet': mnuOpen('NewCabinet.aspx', 'New cabinet'); break;
+    case 'TINewFolder': if (mnuNeed(fd, 'a cabinet or folder')) mnuOpen('NewFolder.aspx?PID=' + q(fd), 'New folder'); break;
+    case 'TINewRecord': if (mnuNeed(fd, 'a folder')) mnuOpen('RTNNewRecord.aspx?FDID=' + q(fd), 'New record'); break;
+    case 'TIImport': case 'TIImportFile': if (mnuNeed(fd, 'a folder')) mnuOpen('ImportFileEx.aspx?FDID=' + q(fd), 'Import'); break;
+    case 'TIUploadFile': if (mnuNeed(fd, 'a folder')) mnuOpen('UploadFile.aspx?FolderID=' + q(fd), 'Upload'); break;
+    case 'TIScan': if (mnuNeed(fd, 'a folder')) mnuOpen('SylaLin.aspx?FDID=' + q(fd), 'Scanned files'); break;
+    case 'TIDownload': if (mnuNeed(mnuRowID(), 'a file')) window.open('DownloadFile.aspx?FLID=' + q(mnuRowID()) + '&EVENT=3', '_blank'); break;
+    case 'TIDelete': if (mnuNeed(it.id) && confirm('Delete ' + it.name + '?')) __doPostBack('', 'DeleteFileFolderList##' + it.id + '##' + it.grid); break;
+    case 'TIRecycleBin': mnuOpen('RecycleBin.aspx', 'Recycle bin'); break;
+    case 'TITasks': location.href = 'TaskMain.aspx'; break;
+    case 'Properties': if (mnuNeed(it.id)) mnuOpen('PropertyForm.aspx?FID=' + q(it.id), 'Properties'); break;
+    case 'Profile': if (mnuNeed(it.id)) mnuOpen('ViewProfile.aspx?FID=' + q(it.id), 'Profile'); break;
+    case 'Rename': if (mnuNeed(it.id)) mnuOpen('Rename.aspx?FID=' + q(it.id + '*' + it.grid + '*' + it.name), 'Rename'); break;
+    case 'Security': if (mnuNeed(it.id)) mnuOpen('AddSecurity.aspx?MODE=N&FFID=' + q(it.id), 'Security'); break;
+    case 'Relation': if (mnuNeed(it.id, 'a file')) mnuOpen('RelationForm.aspx?FID=' + q(it.id), 'Relations'); break;
+    case 'Ownership': if (mnuNeed(it.id)) mnuOpen('Ownership.aspx?FFID=' + q(it.id), 'Ownership'); break;
+    case 'ChangeOwner': if (mnuNeed(it.id)) mnuOpen('ChangeOwner.aspx?FFID=' + q(it.id), 'Change owner'); break;
+    case 'NewVersion': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('ImportNewVersion.aspx?FID=' + q(mnuRowID()) + '&FName=' + q(mnuCell('NAME')), 'New version'); break;
+    case 'Versions': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('VersionViewer.aspx?FID=' + q(mnuRowID()), 'Versions'); break;
+    case 'QuickEmail': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('QuickEmail.aspx?FFID=' + q(mnuRowID()) + '&FILENAME=' + q(mnuCell('NAME')) + '&Path=', 'E-mail'); break;
+    case 'Notes': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('DocumentNotes.aspx?FFID=' + q(mnuRowID()), 'Notes'); break;
+    case 'Task': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('DocumentTask.aspx?TaskType=TO&TID=&FID=' + q(mnuRowID()) + '&FNAME=' + q(mnuCell('NAME')), 'Task'); break;
+    default:
+      // an e-form of the New menu ("TIEForms♠<id>") opens through Main's post-back; the others go to the server as before
+      if (n.indexOf('TIEForms\u2660') == 0) __doPostBack('', 'OPENEFORM\u2660\u2660' + n.split('\u2660')[1]);
+      else if (s && s.PerformCallback) s.PerformCallback(n);
+  }
+}
+// Main's search buttons: the advanced and the profile search
+function OnAdvanceSearchClick(s, e) { e.processOnServer = false; mnuOpen('AdvancedSearch.aspx', 'Advanced search'); }
+function OnProfileSearchClick(s, e) { e.processOnServer = false; mnuOpen('ProfileSearch.aspx', 'Profile search'); }
+
+// the context menus: shown where the grid's row or the tree's folder is right-clicked
+function mnuHideMenus() { ['ContextMenuMainGrid', 'ContextMenuEmptyGrid'].forEach(function (id) { var m = document.getElementById(id); if (m) m.style.display = 'none'; }); }
+document.addEventListener('contextmenu', function (x) {
+  var row = x.target.closest('#GrdMain tr[data-key]'), node = x.target.closest('#TreeMain li[data-key]');
+  var m = document.getElementById(row ? 'ContextMenuMainGrid' : node ? 'ContextMenuEmptyGrid' : '');
+  if (!m) return;
+  x.preventDefault();
+  if (row) { GrdMain.SetFocusedRowIndex(GrdMain.rows().indexOf(row)); }
+  m.style.cssText = 'display:block;position:fixed;background:#fff;border:1px solid #888;z-index:900;left:' + x.clientX + 'px;top:' + x.clientY + 'px';
+});
+document.addEventListener('click', function (x) { if (!x.target.closest('#ContextMenuMainGrid,#ContextMenuEmptyGrid')) mnuHideMenus(); });
+document.addEventListener('DOMContentLoaded', function () {
+  mnuHideMenus();
+  // the pages name the popups also under their client names (parent._GeneralWindow.Hide() ...)
+  ['GeneralWindow', 'GeneralWindowNoRefresh', 'WinDocBrowser'].forEach(function (n) { if (window[n] && window[n].Hide) window['_' + n] = window[n]; });
+});
+
+// What the pages call on the explorer around them
+function HideGeneralWindow() { if (window.GeneralWindow && GeneralWindow.Hide) GeneralWindow.Hide(); if (window.GeneralWindowNoRefresh && GeneralWindowNoRefresh.Hide) GeneralWindowNoRefresh.Hide(); }
+function RefreshGrid() { HideGeneralWindow(); __doPostBack('', 'FillGrid_EXPLORERMODE##'); }
+function update_folder() { RefreshGrid(); }
+function update_cabinet() { HideGeneralWindow(); __doPostBack('', 'RefreshVirtualTree##'); }
+function Renam_Close(kind) { RefreshGrid(); }
+function RefreshOnProfileChange() { RefreshGrid(); }
+function closeOwnerShipForm() { RefreshGrid(); }
+function closeChangeOwner() { RefreshGrid(); }
+function RefreshTasks() { HideGeneralWindow(); }
+function UpdateMain() { RefreshGrid(); }
+function UpdatemainSearch(what) { HideGeneralWindow(); __doPostBack('', what); }
+function ShowSaveSearch() { mnuOpen('SaveSearch.aspx', 'Save search'); }
