@@ -5,7 +5,7 @@
      index grid holds in column 1 the editor of each index's type and in column 2 its buttons (ClsProfile's grid rows). --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
-<head runat="server"><title>New folder</title><link rel="stylesheet" href="css/site.css" /></head>
+<head runat="server"><title>New folder</title><link rel="stylesheet" href="css/site.css" /><script type="text/javascript">function HideProcessWindow() { if (parent != window && parent.HideProcessWindow) parent.HideProcessWindow(); }</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager2" runat="server" EnablePageMethods="true" />
