@@ -38,8 +38,7 @@
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
   <asp:UpdatePanel ID="UPMain" runat="server" UpdateMode="Conditional"><ContentTemplate>
     <dx:ASPxLabel ID="lblLookIn" runat="server" Text="Look in" />
-    <dx:ASPxDropDownEdit ID="DDLPath" runat="server" />
-    <dx:ASPxTreeView ID="TVPath" runat="server" />
+    <dx:ASPxDropDownEdit ID="DDLPath" runat="server"><DropDownWindowTemplate><dx:ASPxTreeView ID="TVPath" runat="server" /></DropDownWindowTemplate></dx:ASPxDropDownEdit>
     <dx:ASPxButton ID="BtnUpLevel" runat="server" Text="Up" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ Expand(document.getElementById('UpdateFIDs').value, ''); }" /></dx:ASPxButton>
     <dx:ASPxButton ID="BtnMelranex" runat="server" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ Expand('DV', ''); }" /></dx:ASPxButton>
     <dx:ASPxButton ID="btnWorkSpace" runat="server" Text="Workspace" AutoPostBack="false" />

@@ -1,5 +1,6 @@
 // Stand-in for DevExpress's ASPxMenu and ASPxPopupMenu: a list of items (nested) rendered as links that post back
-// the item's name; ItemClick is raised on the server for it.
+// the item's name; ItemClick is raised on the server for it. An item not Enabled/ClientEnabled is drawn greyed and
+// cannot be clicked; one not ClientVisible is hidden.
 using System;
 using System.Collections.Generic;
 using System.Web.UI;
@@ -106,9 +107,12 @@ namespace DevExpress.Web
             {
                 if (!i.Visible) continue;
                 w.AddAttribute("data-item-name", i.Name ?? "");
+                bool off = !i.Enabled || !i.ClientEnabled;   // a disabled item is drawn greyed, without a link, and cannot be clicked
+                if (off) { w.AddAttribute("aria-disabled", "true"); w.AddStyleAttribute(HtmlTextWriterStyle.Color, "#999"); }
+                if (!i.ClientVisible) w.AddStyleAttribute(HtmlTextWriterStyle.Display, "none");
                 w.RenderBeginTag(HtmlTextWriterTag.Li);
                 if (i.TemplateContainer != null) { i.TemplateContainer.RenderControl(w); w.RenderEndTag(); continue; }
-                w.AddAttribute(HtmlTextWriterAttribute.Href, !string.IsNullOrEmpty(i.NavigateUrl) ? i.NavigateUrl : Page.ClientScript.GetPostBackClientHyperlink(this, i.Name ?? ""));
+                if (!off) w.AddAttribute(HtmlTextWriterAttribute.Href, !string.IsNullOrEmpty(i.NavigateUrl) ? i.NavigateUrl : Page.ClientScript.GetPostBackClientHyperlink(this, i.Name ?? ""));
                 w.RenderBeginTag(HtmlTextWriterTag.A);
                 w.WriteEncodedText(i.Text ?? i.Name ?? "");
                 w.RenderEndTag();
@@ -131,7 +135,7 @@ namespace DevExpress.Web
         {
             var list = new List<object>();
             foreach (var i in items)
-                list.Add(new object[] { i.Name, i.Text, i.Visible, i.Enabled, i.ClientVisible, i.NavigateUrl, i.BeginGroup, i.Image.Url, i.ToolTip, SaveItems(i.Items) });
+                list.Add(new object[] { i.Name, i.Text, i.Visible, i.Enabled, i.ClientVisible, i.NavigateUrl, i.BeginGroup, i.Image.Url, i.ToolTip, SaveItems(i.Items), i.ClientEnabled });
             return list.ToArray();
         }
         static void LoadItems(MenuItemCollection items, object[] saved)
@@ -145,6 +149,7 @@ namespace DevExpress.Web
                 i.Visible = (bool)s[2]; i.Enabled = (bool)s[3]; i.ClientVisible = (bool)s[4]; i.NavigateUrl = (string)s[5];
                 i.BeginGroup = (bool)s[6]; i.Image.Url = (string)s[7]; i.ToolTip = (string)s[8];
                 LoadItems(i.Items, (object[])s[9]);
+                if (s.Length > 10) i.ClientEnabled = (bool)s[10];
                 items.Add(i);
             }
         }

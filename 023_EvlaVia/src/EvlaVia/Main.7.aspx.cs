@@ -107,7 +107,11 @@ namespace EvlaVia
                        strFPID = (string)objDB.cmdExecuteScalar("SELECT PROFID FROM FOLDERSTRUCTURE WHERE FOLDERID='" + param[1].ToString().Replace("'", "''") + "'", false);
                    }
                    objDB.closeConnection();
-                   UpdateWorkflowContextMenu(strFPID);
+                   // the item's running workflow (its newest instance, not completed) picks the menu's mode; the result names it
+                   DataTable dtRuns = new JalraVex.MelranexWorkflow.Workflow().GetWorkflowByFileID(param[1]);
+                   e.Result = dtRuns.Rows.Count > 0 && !new JalraVex.MelranexWorkflow.WFInstance(Convert.ToInt32(dtRuns.Rows[0]["INSTANCEID"])).Completed ? dtRuns.Rows[0]["INSTANCEID"].ToString() : "-1";
+                   if (e.Result != "-1") GenerateWorkMenu(WorkflowMode.InProcess, e.Result);
+                   else GenerateWorkMenu(WorkflowMode.Initiate, strFPID);
                }
                 else if (e.Parameter.ToString().StartsWith("CANCELWF") || e.Parameter.ToString().StartsWith("CANCELFROMWFGRID"))//Workflow Content Cancel Performed
                {

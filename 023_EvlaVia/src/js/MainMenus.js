@@ -50,6 +50,7 @@ function OnMainMenuItemClick(s, e) {
     case 'Notes': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('DocumentNotes.aspx?FFID=' + q(mnuRowID()), 'Notes'); break;
     case 'Task': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('DocumentTask.aspx?TaskType=TO&TID=&FID=' + q(mnuRowID()) + '&FNAME=' + q(mnuCell('NAME')), 'Task'); break;
     default:
+      if (mnuWorkflowItem(e.item)) break;
       // an e-form of the New menu ("TIEForms♠<id>") opens through Main's post-back; the others go to the server as before
       if (n.indexOf('TIEForms\u2660') == 0) __doPostBack('', 'OPENEFORM\u2660\u2660' + n.split('\u2660')[1]);
       else if (s && s.PerformCallback) s.PerformCallback(n);
@@ -67,6 +68,7 @@ document.addEventListener('contextmenu', function (x) {
   if (!m) return;
   x.preventDefault();
   if (row) { GrdMain.SetFocusedRowIndex(GrdMain.rows().indexOf(row)); }
+  if (row && sessionStorage.getItem('wfMenuFor') != mnuRowID()) { mnuWorkflowMenu(mnuRowID(), GrdMain.rows().indexOf(row), x.clientX, x.clientY); return; }
   m.style.cssText = 'display:block;position:fixed;background:#fff;border:1px solid #888;z-index:900;left:' + x.clientX + 'px;top:' + x.clientY + 'px';
 });
 document.addEventListener('click', function (x) { if (!x.target.closest('#ContextMenuMainGrid,#ContextMenuEmptyGrid')) mnuHideMenus(); });
@@ -89,3 +91,40 @@ function RefreshTasks() { HideGeneralWindow(); }
 function UpdateMain() { RefreshGrid(); }
 function UpdatemainSearch(what) { HideGeneralWindow(); __doPostBack('', what); }
 function ShowSaveSearch() { mnuOpen('SaveSearch.aspx', 'Save search'); }
+
+// The grid row's "Workflow" submenu (Main's GenerateWorkMenu): built by the server for the right-clicked document
+// (callbackMain "WORKFLOW##<id>", whose result is the item's running instance or -1), then shown again at the same place once the page is back.
+function mnuInstance(id) { return sessionStorage.getItem('wfMenuFor') == id && sessionStorage.getItem('wfMenuInst') || '-1'; }
+function mnuWorkflowMenu(id, i, x, y) {
+  sessionStorage.setItem('wfMenuAt', JSON.stringify({ id: id, i: i, x: x, y: y }));
+  callbackMain.PerformCallback('WORKFLOW##' + id);
+}
+window.addEventListener('load', function () {
+  var at = JSON.parse(sessionStorage.getItem('wfMenuAt') || 'null'), row = at && window.GrdMain && GrdMain.rows()[at.i];
+  sessionStorage.removeItem('wfMenuAt');
+  if (!row || (row.querySelector('td[data-field="PATH"]') || {}).textContent.split('\\').pop() != at.id) { sessionStorage.removeItem('wfMenuFor'); return; }
+  sessionStorage.setItem('wfMenuFor', at.id); sessionStorage.setItem('wfMenuInst', window.callbackMain_result || '-1');
+  row.querySelector('td').dispatchEvent(new MouseEvent('contextmenu', { bubbles: true, clientX: at.x, clientY: at.y }));
+});
+function mnuPage(name, args) { return fetch('Main.aspx/' + name, { method: 'POST', headers: { 'Content-Type': 'application/json; charset=utf-8' }, body: JSON.stringify(args) }).then(function (r) { return r.json(); }).then(function (r) { return r.d; }); }
+// its items: a workflow to start (its WFID), the instance's step, actions (transition ids), ownership, cancel, delegate,
+// and the documents, history and action report; the pages open in GeneralWindowNoRefresh
+function mnuWorkflowItem(item) {
+  var p = item.parent || {}, n = item.name, id = mnuRowID(), name = mnuCell('NAME'), inst = mnuInstance(id), q = encodeURIComponent;
+  var doc = '&FILEID=' + q(id) + '&FILENAME=' + q(name), win = 'GeneralWindowNoRefresh';
+  if (n == 'Workflow') return true;
+  if (n == 'WFDocsList') mnuOpen('WFDocsList.aspx?INSTANCEID=' + inst + doc, 'Documents', win);
+  else if (n == 'Workflow History') mnuOpen('WF_WorkFlowHistory.aspx?INSTANCEID=' + inst + doc, 'History', win);
+  else if (n == 'WFActionReportMain') mnuOpen('wfActionReport.aspx?INSTANCEID=' + inst + doc, 'Action report', win);
+  else if (n == 'OPENSTEP') mnuOpen('WFProcessEx.aspx?WFID=' + inst + '&TREETAG=WFLOWMW', 'Step', win);
+  else if (n == 'TAKEOWNERSHIP' || n == 'SURRENDEROWNERSHIP') mnuPage(n == 'TAKEOWNERSHIP' ? 'TakeOwnership' : 'SurrenderOwnership', { InstanceID: inst }).then(function () { sessionStorage.removeItem('wfMenuFor'); });
+  else if (n == 'CANCELWF') { var why = prompt('Reason for cancelling the workflow:'); if (why != null) callbackMain.PerformCallback('CANCELWF##' + inst + '##' + why); }
+  else if (n == 'DELEGATE') mnuPage('CanDelegateWFTask', { InstanceID: inst, TreeTag: 'WFLOWMW' }).then(function (r) { if (r == 'T') mnuOpen('WFDelegateTask.aspx?WFINSID=' + inst, 'Delegate', win); else alert('This task cannot be delegated.'); });
+  else if (p.name != 'Workflow' || n == 'Workflow') return false;
+  else if (inst != '-1') mnuOpen('WFProcess.aspx?WFID=' + inst + '&TREETAG=WFLOWMW&TRANSID=' + q(n), 'Action', win);
+  else mnuPage('ValidateWFInitiateFile', { FFID: id, WFID: n, FFNAME: name }).then(function (r) {
+    var why = { DR: 'A workflow cannot be started on a drawer.', RIGHTS: 'You have no rights to start a workflow on this item.', WF: 'This item is already in a workflow.', PR: 'This workflow is not offered for the item\'s profile.' }[r];
+    if (why) alert(why); else mnuOpen('WFInitiate.aspx?WFID=' + q(n) + '&DOCID=' + q(id), 'Start workflow', win);
+  });
+  return true;
+}
