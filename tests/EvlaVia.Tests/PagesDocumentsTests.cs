@@ -62,6 +62,7 @@ namespace EvlaVia.Tests
             Assert.Contains("<option value=\".pdf\"", form);
             string cabinet = Post(page, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "ExpandGrid##FD00000001##Contracts####*.*" }, { "ddlFilter", "*.*" } });
             Assert.Contains("offer.txt", cabinet);
+            Assert.DoesNotMatch("alert\\(", cabinet);   // the path's tree (TVPath in DDLPath's drop-down) is filled
             string pdf = Post(page, cabinet, new Dictionary<string, string> { { "__EVENTARGUMENT", "Filter" }, { "ddlFilter", ".pdf" } });
             Assert.DoesNotContain("offer.txt", pdf);
             Assert.DoesNotMatch("alert\\(", pdf);

@@ -1,0 +1,73 @@
+using System.Collections.Generic;
+using System.Net;
+using System.Net.Http;
+using System.Text;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>The explorer's grid context menu "Workflow" (Main's GenerateWorkMenu, built on callbackMain's "WORKFLOW##<id>"):
+    /// a document with a profile is offered the workflows it may start; once one runs, the menu holds its step's actions,
+    /// under the "Take action" header, which cannot be clicked.</summary>
+    [Collection("site")]
+    public class PagesWorkflowMenuTests
+    {
+        readonly SiteFixture site;
+        readonly HttpClient http;
+        public PagesWorkflowMenuTests(SiteFixture site)
+        {
+            this.site = site;
+            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer(), AllowAutoRedirect = false }) { Timeout = System.TimeSpan.FromMinutes(5) };
+            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
+        }
+
+        object Sql(string sql)
+        {
+            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
+            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
+            {
+                c.Open();
+                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
+            }
+        }
+
+        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
+
+        string Post(string page, string html, Dictionary<string, string> values)
+        {
+            foreach (Match m in Regex.Matches(html, "<input type=\"hidden\" id=\"[^\"]*\" name=\"([^\"]*)\" value=\"([^\"]*)\""))
+                if (!values.ContainsKey(m.Groups[1].Value)) values[m.Groups[1].Value] = WebUtility.HtmlDecode(m.Groups[2].Value);
+            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
+            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
+            return WebUtility.HtmlDecode(http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result);
+        }
+
+        [Fact]
+        public void ADocumentsWorkflowMenuOffersItsWorkflowsThenItsStepsActions()
+        {
+            string page0 = http.GetStringAsync(site.Url + "Default.aspx").Result;
+            Post("Default.aspx", page0, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
+            string main = http.GetStringAsync(site.Url + "Main.aspx").Result;
+            var upload = new MultipartFormDataContent();
+            upload.Add(new ByteArrayContent(Encoding.UTF8.GetBytes("terms")), "file", "terms.txt");
+            string id = http.PostAsync(site.Url + "UploadFile.aspx?FolderID=FD00000001", upload).Result.Content.ReadAsStringAsync().Result.Trim();
+            Sql("UPDATE USERMASTER SET FULLNAME = 'Site Administrator' WHERE USERID = 'UR0001'");   // as the workflow tests start workflows
+            Sql("INSERT INTO PROFILE (PROFILEID, PROFILENAME) VALUES ('PR9310', 'Terms')");
+            Sql("UPDATE CONTAINER SET PROFID = 'PR9310' WHERE FILEID = '" + id + "'");
+            Sql("INSERT INTO WFMASTER (WFID, WFNAME, WFDESC, CREATEDBY, MANAGERS, WATCHERS, ISVALID, AVAILABLEPROFILES) VALUES ('WF00000931', 'Sign-off', 'One step', 'UR0001', 'UR0001', '', 1, 'PR9310')");
+            Sql("INSERT INTO WFSTEPS (STEPID, WFID, ORDERNO, STEPNAME, STEPINSTRUCTIONS, PARTICIPANTS, DUEBY, REFDOCIDS) VALUES ('ST00000931', 'WF00000931', 1, 'Sign', 'Sign the terms', 'UR0001', 2, '')");
+            Sql("INSERT INTO WFSTEPTRANSITIONS (TRANSID, STEPID, ORDERNO, ACTIONNAME, COMPLETESWF, MOVESTOSTEP) VALUES ('TR00000931', 'ST00000931', 1, 'Signed', 1, '')");
+
+            string menu = Post("Main.aspx", main, new Dictionary<string, string> { { "__EVENTTARGET", "callbackMain" }, { "__EVENTARGUMENT", "WORKFLOW##" + id } });
+            Assert.Matches("data-item-name=\"WF00000931\"><a href=\"[^\"]+\">Sign-off<", menu);
+
+            string start = "WFInitiate.aspx?WFID=WF00000931&DOCID=" + id;
+            Post(start, http.GetStringAsync(site.Url + start).Result, new Dictionary<string, string> { { "__EVENTARGUMENT", "COMMIT" }, { "txtComments", "Sign please" } });
+            menu = Post("Main.aspx", menu, new Dictionary<string, string> { { "__EVENTTARGET", "callbackMain" }, { "__EVENTARGUMENT", "WORKFLOW##" + id } });
+            Assert.Matches("data-item-name=\"TAKEACTION\" aria-disabled=\"true\"[^>]*><a>", menu);
+            Assert.Matches("data-item-name=\"TR00000931\"><a href=\"[^\"]+\">\\s*Signed<", menu);
+            Assert.DoesNotContain("data-item-name=\"WF00000931\"", menu);
+        }
+    }
+}
