@@ -193,5 +193,32 @@ namespace DevExpress.Web
             }
             w.RenderEndTag();
         }
+        // The nodes (name, text, image, expanded, children) and the selected node are kept in the view state, as the tree
+        // keeps them across post-backs.
+        protected override object SaveViewState() { return new object[] { base.SaveViewState(), SaveNodes(Nodes), SelectedNode?.Name }; }
+        protected override void LoadViewState(object state)
+        {
+            var s = state as object[];
+            if (s == null) { base.LoadViewState(state); return; }
+            base.LoadViewState(s[0]);
+            LoadNodes(Nodes, (object[])s[1]);
+            if (s[2] != null) SelectedNode = Nodes.FindByName((string)s[2]);
+        }
+        static object[] SaveNodes(TreeViewNodeCollection nodes)
+        {
+            var list = new List<object>();
+            foreach (var n in nodes) list.Add(new object[] { n.Name, n.Text, n.Image.Url, n.Expanded, SaveNodes(n.Nodes) });
+            return list.ToArray();
+        }
+        static void LoadNodes(TreeViewNodeCollection nodes, object[] saved)
+        {
+            nodes.Clear();
+            foreach (object[] s in saved)
+            {
+                var n = nodes.Add((string)s[1], (string)s[0]);
+                n.Image.Url = (string)s[2]; n.Expanded = (bool)s[3];
+                LoadNodes(n.Nodes, (object[])s[4]);
+            }
+        }
     }
 }

@@ -65,6 +65,7 @@ namespace EvlaVia.Tests
             Assert.DoesNotMatch("alert\\(", cabinet);   // the path's tree (TVPath in DDLPath's drop-down) is filled
             string pdf = Post(page, cabinet, new Dictionary<string, string> { { "__EVENTARGUMENT", "Filter" }, { "ddlFilter", ".pdf" } });
             Assert.DoesNotContain("offer.txt", pdf);
+            Assert.Contains(">Contracts</a>", pdf);   // the path's tree keeps its nodes across the post-back
             Assert.DoesNotMatch("alert\\(", pdf);
         }
 
