@@ -3,7 +3,7 @@
 <%-- The audit trail: events by date, user, event kind and location, listed in gvEvent (its callback) and exported through mnuExporter. --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
-<head runat="server"><title>Audit trail</title><link rel="stylesheet" href="css/site.css" /></head>
+<head runat="server"><title>Audit trail</title><link rel="stylesheet" href="css/site.css" /><script type="text/javascript">function HideProcessWindow() { }</script></head>
 <body>
 <form id="form1" runat="server">
   <dx:ASPxRoundPanel ID="rpnlAuditTrail" runat="server" HeaderText="Audit trail">

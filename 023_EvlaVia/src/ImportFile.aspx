@@ -3,7 +3,7 @@
 <%-- ImportFile: the controls its code-behind declares, in their plainest working markup, with the events it handles. --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
-<head runat="server"><title>ImportFile</title><link rel="stylesheet" href="css/site.css" /></head>
+<head runat="server"><title>ImportFile</title><link rel="stylesheet" href="css/site.css" /><script type="text/javascript">function HideProcessWindow() { }</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" EnablePageMethods="true" />

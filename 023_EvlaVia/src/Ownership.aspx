@@ -4,7 +4,7 @@
      working markup; the check box enables the user list (post-back chkOwnerShip_Check), OK saves (SAVEOWNERSHIP). --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
-<head runat="server"><title>Ownership</title><link rel="stylesheet" href="css/site.css" /></head>
+<head runat="server"><title>Ownership</title><link rel="stylesheet" href="css/site.css" /><script type="text/javascript">function HideProcessWindow() { }</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />

@@ -5,7 +5,7 @@
      "FILLGROUPS", "FILLEXTUSERS", ...; UsersGroups.Page_Load). New/Edit open NewUser.aspx and NewGroup.aspx. --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
-<head runat="server"><title>Users and groups</title><link rel="stylesheet" href="css/site.css" /></head>
+<head runat="server"><title>Users and groups</title><link rel="stylesheet" href="css/site.css" /><script type="text/javascript">function HideProcessWindow() { }</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />

@@ -4,7 +4,7 @@
      events it handles (postback arguments RefreshVersions, DeleteVersion#<version id>##<name>). --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
-<head runat="server"><title>Versions</title><link rel="stylesheet" href="css/site.css" /></head>
+<head runat="server"><title>Versions</title><link rel="stylesheet" href="css/site.css" /><script type="text/javascript">function HideProcessWindow() { }</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />

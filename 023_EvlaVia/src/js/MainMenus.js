@@ -17,6 +17,8 @@ function mnuOpen(url, header, win) {
   w.SetContentUrl(url); w.Show();
   if (!e.querySelector('.mnuClose')) { var x = document.createElement('a'); x.href = '#'; x.className = 'mnuClose'; x.textContent = '\u2715'; x.style.cssText = 'float:right;padding:2px 8px'; x.onclick = function () { w.Hide(); return false; }; e.insertBefore(x, e.firstChild); }
 }
+// a grid item's owner (OWNERID of the grid's cp_values, "ID|...|OWNERID|..."); a tree folder's is not in the page
+function mnuOwner(id) { var v = (window.GrdMain && GrdMain.cp_values || []).filter(function (r) { return r.split('|')[0] == id; })[0]; return v ? v.split('|')[7] : ''; }
 function mnuNeed(id, what) { if (!id) alert('Select ' + (what || 'a folder or file') + ' first.'); return !!id; }
 
 // ToolbarMain (ClientSideEvents ItemClick), ContextMenuMainGrid (a grid row) and ContextMenuEmptyGrid (the tree's folder)
@@ -42,15 +44,19 @@ function OnMainMenuItemClick(s, e) {
     case 'Rename': if (mnuNeed(it.id)) mnuOpen('Rename.aspx?FID=' + q(it.id + '*' + it.grid + '*' + it.name), 'Rename'); break;
     case 'Security': if (mnuNeed(it.id)) mnuOpen('AddSecurity.aspx?MODE=N&FFID=' + q(it.id), 'Security'); break;
     case 'Relation': if (mnuNeed(it.id, 'a file')) mnuOpen('RelationForm.aspx?FID=' + q(it.id), 'Relations'); break;
-    case 'Ownership': if (mnuNeed(it.id)) mnuOpen('Ownership.aspx?FFID=' + q(it.id), 'Ownership'); break;
-    case 'ChangeOwner': if (mnuNeed(it.id)) mnuOpen('ChangeOwner.aspx?FFID=' + q(it.id), 'Change owner'); break;
+    case 'Ownership': if (mnuNeed(it.id)) mnuOpen('Ownership.aspx?FFID=' + q(it.id) + '&OWNERSHIPID=', 'Ownership'); break;
+    case 'ChangeOwner': if (mnuNeed(it.id)) mnuOpen('ChangeOwner.aspx?FFID=' + q(it.id) + '&OWNERID=' + q(mnuOwner(it.id)), 'Change owner'); break;
     case 'NewVersion': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('ImportNewVersion.aspx?FID=' + q(mnuRowID()) + '&FName=' + q(mnuCell('NAME')), 'New version'); break;
     case 'Versions': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('VersionViewer.aspx?FID=' + q(mnuRowID()), 'Versions'); break;
     case 'QuickEmail': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('QuickEmail.aspx?FFID=' + q(mnuRowID()) + '&FILENAME=' + q(mnuCell('NAME')) + '&Path=', 'E-mail'); break;
     case 'Notes': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('DocumentNotes.aspx?FFID=' + q(mnuRowID()), 'Notes'); break;
     case 'Task': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('DocumentTask.aspx?TaskType=TO&TID=&FID=' + q(mnuRowID()) + '&FNAME=' + q(mnuCell('NAME')), 'Task'); break;
+    case 'Clear Status': if (mnuNeed(it.id)) __doPostBack('', 'ClearStatus##' + it.id); break;
     default:
       if (mnuWorkflowItem(e.item)) break;
+      // a document status (FLGDV##<flag>##<icon>) set on the item; an e-mail template (mnuEmlTemp,<id>) for the grid's file
+      if (n.indexOf('FLGDV##') == 0) { if (mnuNeed(it.id)) __doPostBack('', n + '##' + it.id); break; }
+      if (n.indexOf('mnuEmlTemp,') == 0) { if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('EmailTemplates_client.aspx?FFID=' + q(mnuRowID()) + '&FNM=' + q(mnuCell('NAME')) + '&ID=' + q(n.split(',')[1]), 'E-mail'); break; }
       // an e-form of the New menu ("TIEForms♠<id>") opens through Main's post-back; the others go to the server as before
       if (n.indexOf('TIEForms\u2660') == 0) __doPostBack('', 'OPENEFORM\u2660\u2660' + n.split('\u2660')[1]);
       else if (s && s.PerformCallback) s.PerformCallback(n);
