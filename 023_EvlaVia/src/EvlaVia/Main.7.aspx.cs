@@ -107,9 +107,10 @@ namespace EvlaVia
                        strFPID = (string)objDB.cmdExecuteScalar("SELECT PROFID FROM FOLDERSTRUCTURE WHERE FOLDERID='" + param[1].ToString().Replace("'", "''") + "'", false);
                    }
                    objDB.closeConnection();
-                   // the item's running workflow (its newest instance, not completed) picks the menu's mode; the result names it
+                   // the item's running workflow (its newest instance, neither completed nor cancelled) picks the menu's mode; the result names it
                    DataTable dtRuns = new JalraVex.MelranexWorkflow.Workflow().GetWorkflowByFileID(param[1]);
-                   e.Result = dtRuns.Rows.Count > 0 && !new JalraVex.MelranexWorkflow.WFInstance(Convert.ToInt32(dtRuns.Rows[0]["INSTANCEID"])).Completed ? dtRuns.Rows[0]["INSTANCEID"].ToString() : "-1";
+                   JalraVex.MelranexWorkflow.WFInstance wfRun = dtRuns.Rows.Count > 0 ? new JalraVex.MelranexWorkflow.WFInstance(Convert.ToInt32(dtRuns.Rows[0]["INSTANCEID"])) : null;
+                   e.Result = wfRun != null && !wfRun.Completed && !wfRun.Cancelled ? wfRun.InstanceID.ToString() : "-1";
                    if (e.Result != "-1") GenerateWorkMenu(WorkflowMode.InProcess, e.Result);
                    else GenerateWorkMenu(WorkflowMode.Initiate, strFPID);
                }
