@@ -5579,7 +5579,8 @@ GO
 -- A user's rights on a web e-form below: he owns it, or he or one of his groups (or the everyone group GR0000) is in
 -- its list (VISIBILITYLIST fill, MANAGERLIST manage, EDITORLIST edit; comma lists of user and group ids).
 
--- The categories (MODE -1: CATEGORYID, CATEGORYNAME by name); else MODE is a category's id (0 adds one named
+-- The categories (MODE -1: CATEGORYID, CATEGORYNAME by name, after the choice of none, -1, which the pages' lists
+-- start with and eFormHome's new form reads as no category); else MODE is a category's id (0 adds one named
 -- CATEGORYNAME), renamed, or with DELETEMODE 1 deleted (its forms keep no category).
 CREATE PROCEDURE WEBEFORM_SAVECATEGORY @MODE INT, @DELETEMODE INT = 0, @CATEGORYNAME NVARCHAR(255) = NULL
 AS
@@ -5587,7 +5588,8 @@ BEGIN
     SET NOCOUNT ON
     DECLARE @ID INT
     IF @MODE = -1
-        SELECT CATEGORYID, CATEGORYNAME FROM WEBEFORM_CATEGORY ORDER BY CATEGORYNAME
+        SELECT CATEGORYID, CATEGORYNAME FROM (SELECT -1 AS CATEGORYID, N'None' AS CATEGORYNAME, 0 AS S
+            UNION ALL SELECT CATEGORYID, CATEGORYNAME, 1 FROM WEBEFORM_CATEGORY) C ORDER BY S, CATEGORYNAME
     ELSE IF @DELETEMODE = 1
     BEGIN
         UPDATE WEBEFORM_MASTER SET CATEGORYID = NULL WHERE CATEGORYID = @MODE

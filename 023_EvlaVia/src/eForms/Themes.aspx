@@ -1,9 +1,24 @@
 <%@ Page Language="C#" MasterPageFile="eFormMain1.Master" AutoEventWireup="true" Inherits="EvlaVia.eForms.Themes" %>
 <%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
-<%-- The e-forms' themes (idThemesList; the post-back "SAVETHEME" saves one). Needs the WEBEFORM_* procedures, absent from the database scripts. --%>
+<%-- The e-forms' themes (idThemesList; the post-back "SAVETHEME" saves one). --%>
 <asp:Content ID="Content1" ContentPlaceHolderID="head" runat="server"></asp:Content>
 <asp:Content ID="Content2" ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
   <asp:Localize ID="Localize1" runat="server" />
   <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <select id="idThemesList" runat="server"></select>
+  <%-- plainest client script: a theme's name and its style (THEMEDATA, as text) saved new ("Create New.." chosen) or
+       over the theme chosen, copied or deleted, posted as the code-behind reads them --%>
+  <p>Name <input type="text" id="idThemeName" /></p>
+  <p>Style <textarea id="idThemeData" rows="4" cols="60"></textarea></p>
+  <p><input type="button" id="idSaveTheme" value="Save" onclick="SaveTheme()" />
+    <input type="button" id="idDupThemes" value="Copy" onclick="__doPostBack('', 'CREATEDUPLICATETHEME')" />
+    <input type="button" id="idDelThemes" value="Delete" onclick="__doPostBack('', 'DELETETHEME')" /></p>
+  <p id="idMessage" class="message"></p>
+  <script type="text/javascript">
+    function SaveTheme() {
+      var l = document.getElementById('<%= idThemesList.ClientID %>'), d = document.getElementById('idThemeName').value + '\u2666' + document.getElementById('idThemeData').value;
+      __doPostBack('', (l.value == '0' ? 'SAVETHEME\u2666\u2666' : 'UPDATETHEME\u2666\u2666') + d);
+    }
+    function DisplayMessages(m) { document.getElementById('idMessage').textContent = m; }
+  </script>
 </asp:Content>

@@ -1,0 +1,128 @@
+using System.Collections.Generic;
+using System.Linq;
+using System.Net;
+using System.Net.Http;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>The web e-forms (eForms/eFormHome, Reports, Themes) over the WEBEFORM_* procedures: a form made and
+    /// listed, a report of it, a theme; the names and rights the pages check.</summary>
+    [Collection("site")]
+    public class PagesEFormsTests
+    {
+        readonly SiteFixture site;
+        readonly HttpClient http;
+        public PagesEFormsTests(SiteFixture site)
+        {
+            this.site = site;
+            // DESIGNER may make forms (the CREATEFORM right, 11th) but owns none of ADMIN's
+            if (Sql("SELECT COUNT(*) FROM USERMASTER WHERE USERID = 'UR0024'").ToString() == "0")
+                Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS, APPRIGHT) SELECT 'UR0024', 'DESIGNER', PASSWARD, 'N', 1, 0, 0, 0, 1, 'NNNNNNNNNNYN' FROM USERMASTER WHERE USERID = 'UR0001'");
+            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer(), AllowAutoRedirect = false }) { Timeout = System.TimeSpan.FromMinutes(5) };
+            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
+        }
+
+        object Sql(string sql)
+        {
+            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
+            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
+            {
+                c.Open();
+                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
+            }
+        }
+
+        string Get(string page) { return http.GetStringAsync(site.Url + page).Result; }
+        /// <summary>Posts the page's form back as a browser does (its hidden fields, then the pairs given).</summary>
+        HttpResponseMessage Send(string page, string html, params string[] pairs)
+        {
+            var values = new Dictionary<string, string> { { "__EVENTTARGET", "" }, { "__EVENTARGUMENT", "" } };
+            foreach (Match m in Regex.Matches(html, "<input[^>]*type=\"hidden\"[^>]*>"))
+            {
+                Match name = Regex.Match(m.Value, "name=\"([^\"]*)\""), value = Regex.Match(m.Value, "value=\"([^\"]*)\"");
+                if (name.Success) values[WebUtility.HtmlDecode(name.Groups[1].Value)] = WebUtility.HtmlDecode(value.Groups[1].Value);
+            }
+            for (int i = 0; i < pairs.Length; i += 2) values[pairs[i]] = pairs[i + 1];
+            var body = new StringContent(string.Join("&", values.Select(v => WebUtility.UrlEncode(v.Key) + "=" + WebUtility.UrlEncode(v.Value))),
+                System.Text.Encoding.UTF8, "application/x-www-form-urlencoded");
+            return http.PostAsync(site.Url + page, body).Result;
+        }
+        string Post(string page, string html, params string[] pairs) { return WebUtility.HtmlDecode(Send(page, html, pairs).Content.ReadAsStringAsync().Result); }
+        void Login(string user) { Send("Default.aspx", Get("Default.aspx"), "txtUserName", user, "txtPassword", "x", "btnLogin", "Login"); }
+        const string Cat = "ctl00$ContentPlaceHolder1$idCat_DropDown";
+
+        [Fact]
+        public void AFormIsMadeInItsCategoryAndListed()
+        {
+            Login("ADMIN");
+            string home = Post("eForms/eFormHome.aspx", Get("eForms/eFormHome.aspx"), "__EVENTARGUMENT", "CATEGORY\u2660\u2660Leave forms\u26600");
+            string category = Regex.Match(home, "<option[^>]*value=\"(\\d+)\">Leave forms").Groups[1].Value;
+            Assert.NotEqual("", category);
+            HttpResponseMessage made = Send("eForms/eFormHome.aspx", home, "__EVENTARGUMENT", "NAMEDESC\u2660Leave request\u2660Days off", Cat, category);
+            // on to the designer with the form's id, which the placeholder key leaves empty
+            Assert.Equal("/eForms/Designer.aspx?eid=", made.Headers.Location.OriginalString.Substring(made.Headers.Location.OriginalString.IndexOf("/eForms/")));
+            string id = (string)Sql("SELECT EFORMID FROM WEBEFORM_MASTER WHERE NAME = 'Leave request'");
+            Assert.Matches("^WE\\d{8}$", id);
+            Assert.Equal(category, Sql("SELECT CATEGORYID FROM WEBEFORM_MASTER WHERE EFORMID = '" + id + "'").ToString());
+            string list = WebUtility.HtmlDecode(Get("eForms/eFormHome.aspx"));
+            Assert.Contains("data-key=\"" + id + "\"", list);
+            Assert.Contains("Leave request", list);
+        }
+
+        [Fact]
+        public void AReportIsMadeForAFormAndListed()
+        {
+            Login("ADMIN");
+            Sql("INSERT INTO WEBEFORM_MASTER (EFORMID, NAME, DESCRIPTION, OWNER, FORMDATA) VALUES ('WE00000241', 'Expense claim', '', 'UR0001', '')");
+            Get("eForms/eFormHome.aspx");   // the e-form pages' frame wants the list in the session
+            string reports = Get("eForms/Reports.aspx");
+            Assert.Contains("<option value=\"WE00000241\">Expense claim</option>", reports);
+            HttpResponseMessage made = Send("eForms/Reports.aspx", reports, "__EVENTARGUMENT", "NEWREPORT\u2660\u2660Claims by month\u2660All claims",
+                "ctl00$ContentPlaceHolder1$idFormName", "WE00000241");
+            Assert.Contains("ReportDesigner.aspx?id=", made.Headers.Location.OriginalString);
+            string rid = (string)Sql("SELECT REPORTID FROM WEBEFORM_REPORTS WHERE EFORMID = 'WE00000241'");
+            Assert.Matches("^RP\\d{8}$", rid);
+            string list = WebUtility.HtmlDecode(Get("eForms/Reports.aspx"));
+            Assert.Contains("data-key=\"" + rid + "\"", list);
+            Assert.Contains("Claims by month", list);
+        }
+
+        [Fact]
+        public void AThemeIsSavedAndASecondOfTheSameNameRefused()
+        {
+            Login("ADMIN");
+            Get("eForms/eFormHome.aspx");
+            string themes = Post("eForms/Themes.aspx", Get("eForms/Themes.aspx"), "__EVENTARGUMENT", "SAVETHEME\u2666\u2666Harbour\u2666body { color: navy }");
+            string id = (string)Sql("SELECT THEMEID FROM WEBEFORM_THEMES WHERE THEMENAME = 'Harbour'");
+            Assert.Matches("^TH\\d{8}$", id);
+            Assert.Contains("<option selected=\"selected\" value=\"" + id + "\">Harbour</option>", themes);
+            Assert.Contains("Theme with same name already exists.", Post("eForms/Themes.aspx", themes, "__EVENTARGUMENT", "SAVETHEME\u2666\u2666harbour\u2666p { }"));
+            Assert.Equal(1, (int)Sql("SELECT COUNT(*) FROM WEBEFORM_THEMES WHERE THEMENAME LIKE 'harbour'"));
+        }
+
+        [Fact]
+        public void AFormsNameIsTakenOnceAndOnlyItsOwnerOrEditorsListOrDeleteIt()
+        {
+            Sql("INSERT INTO WEBEFORM_MASTER (EFORMID, NAME, DESCRIPTION, OWNER, FORMDATA) VALUES ('WE00000242', 'Site visit', '', 'UR0001', '')");
+            Login("ADMIN");
+            string home = Get("eForms/eFormHome.aspx");
+            Assert.Contains("An e-form with this name already exists.", Post("eForms/eFormHome.aspx", home, "__EVENTARGUMENT", "NAMEDESC\u2660Site visit\u2660again", Cat, "-1"));
+            Assert.Equal(1, (int)Sql("SELECT COUNT(*) FROM WEBEFORM_MASTER WHERE NAME = 'Site visit'"));
+
+            Login("DESIGNER");
+            home = Get("eForms/eFormHome.aspx");
+            Assert.DoesNotContain("WE00000242", home);
+            Assert.Contains("You do not have the rights to change this e-form.", Post("eForms/eFormHome.aspx", home, "__EVENTARGUMENT", "Delete##WE00000242"));
+            Assert.Equal(1, (int)Sql("SELECT COUNT(*) FROM WEBEFORM_MASTER WHERE EFORMID = 'WE00000242'"));
+
+            // named an editor (as Options' Security tab stores it), he sees the form and may delete it
+            Sql("UPDATE WEBEFORM_MASTER SET EDITORLIST = 'UR0024,' WHERE EFORMID = 'WE00000242'");
+            home = Get("eForms/eFormHome.aspx");
+            Assert.Contains("data-key=\"WE00000242\"", home);
+            Assert.Contains("Forms.aspx", Send("eForms/eFormHome.aspx", home, "__EVENTARGUMENT", "Delete##WE00000242").Headers.Location.OriginalString);
+            Assert.Equal(0, (int)Sql("SELECT COUNT(*) FROM WEBEFORM_MASTER WHERE EFORMID = 'WE00000242'"));
+        }
+    }
+}
