@@ -38,7 +38,7 @@ cp "$src"/bin/Debug/net48/*.dll "$site/bin/"
 cp "$src"/*.aspx "$src"/*.ashx "$src"/*.svc "$src/Global.asax" "$src/Web.config" "$site/"
 mkdir -p "$site/Controls" && cp "$src"/Controls/*.ascx "$site/Controls/"
 mkdir -p "$site/eForms" && cp "$src"/eForms/* "$site/eForms/"   # the e-form pages (eForms/DataCollect.aspx ...)
-mkdir -p "$site/SignRequest" && cp "$src"/SignRequest/*.aspx "$site/SignRequest/"
+mkdir -p "$site/SignRequest" && cp "$src"/SignRequest/*.aspx "$src"/SignRequest/*.html "$site/SignRequest/"   # Sign.html: the signing pad
 mkdir -p "$site/web_Digi_Sign" && cp "$src"/web_Digi_Sign/*.aspx "$site/web_Digi_Sign/"
 cp -r "$src/App_Themes" "$src/images" "$src/css" "$src/js" "$site/"
 sed -i "s/Data Source=127.0.0.1,[0-9]*;/Data Source=127.0.0.1,${SQLSTANDIN_PORT:-14333};/; s/Initial Catalog=DVSB;/Initial Catalog=${DVSB_DB:-DVSB};/" "$site/Web.config"
