@@ -65,5 +65,21 @@ namespace EvlaVia
             }
             catch (Exception Ex) { Common.Error_Display(Ex); }
         }
+
+        // Classes/TwoFA's [WebMethod]s are static members of a plain class, which no web service serves: the page's
+        // script reaches them through these page methods (the app's first code, then the secret for the user whom
+        // TwoFA.GenerateURI names: the one setting up at sign-in, else the signed-in user)
+        [System.Web.Services.WebMethod]
+        public static bool VerifyCode(string scrt, string vcode)
+        {
+            return TwoFA.VerifyCode(scrt, "Melranex", vcode);
+        }
+
+        [System.Web.Services.WebMethod(EnableSession = true)]
+        public static bool SaveTwoFA(string secret)
+        {
+            object user = HttpContext.Current.Session["TWOFAUSER"];
+            return TwoFA.SaveTwoFA(secret, user != null ? user.ToString() : clsAppSetting.ApplicationSetting.UserID);
+        }
     }
 }
