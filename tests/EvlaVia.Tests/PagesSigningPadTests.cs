@@ -1,0 +1,105 @@
+using System.Collections.Generic;
+using System.Net;
+using System.Net.Http;
+using System.Text;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>The signing pad's calls (SignRequest/Sign.html, as the outside signer's page loads it) and the
+    /// authenticator app's set-up (TwoFAAuthApp's script), over HTTP.</summary>
+    [Collection("site")]
+    public class PagesSigningPadTests
+    {
+        readonly SiteFixture site;
+        readonly HttpClient http;
+        public PagesSigningPadTests(SiteFixture site)
+        {
+            this.site = site;
+            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer(), AllowAutoRedirect = false }) { Timeout = System.TimeSpan.FromMinutes(5) };
+            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
+        }
+
+        object Sql(string sql)
+        {
+            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
+            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
+            {
+                c.Open();
+                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
+            }
+        }
+
+        /// <summary>A page method's answer (its "d"), called as the pages' scripts call it.</summary>
+        string Call(string method, string json)
+        {
+            string answer = http.PostAsync(site.Url + method, new StringContent(json, Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Result;
+            return Regex.Unescape(Regex.Match(answer, "^\\{\"d\":\"?(.*?)\"?\\}$").Groups[1].Value);
+        }
+
+        [Fact]
+        public void ASignerAdoptsASignatureOnThePadAndTheSigningStopsWithoutACertificateTheCodeCanOpen()
+        {
+            // a request of UR0003 for one recipient with a signature field on the document's first page
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, FULLNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) VALUES ('UR0003', 'SENDER', 'Sam Sender', 'x', '1', 1, 0, 0, 0, 1)");
+            Sql("EXEC SIGNREQUEST_CREATENEWSIGNREQUEST @TOKENID = 'PADTOKEN000000000000000000000001', @USERID = 'UR0003', @REQPSWD = 0, @PASSWORD = NULL, @EXPIRY = 0, @EXPIRYDATE = NULL," +
+                " @NOTIFY = '', @MESSAGE = '', @CREATEDDATE = NULL, @STATUS = 0, @RECIPIENT_SUBTOKENID = 'PADSUB00000000000000000000000001', @RECIPIENT_ORDER = '0'," +
+                " @RECIPIENT_EMAIL = N'erin@example.org', @RECIPIENT_NAME = N'Erin Signer', @RECIPIENT_STATUS = '1', @FILEINFO_FILEID = 'FL00000001', @FILENAME_PATH = N'offer.txt'," +
+                " @SIGNINFO_FIELDTYPE = N'Sign', @SIGNINFO_SIGNLOCATION = N'100,700', @SIGNINFO_SIGNSIZE = N'120,40', @SIGNINFO_SUBTOKENID = N'PADSUB00000000000000000000000001'," +
+                " @SIGNINFO_FILEIDS = N'FL00000001', @SIGNINFO_PAGENUM = N'1'");
+            const string token = "PADTOKEN000000000000000000000001", sub = "PADSUB00000000000000000000000001";
+            // the pad stands where the signer's page loads it, and fills its name boxes from the recipient
+            Assert.Contains("WebForm1.aspx/", http.GetStringAsync(site.Url + "SignRequest/Sign.html?tokenid=" + token + "&subtokenid=" + sub).Result);
+            Assert.Equal("Erin Signer", Call("SignRequest/WebForm1.aspx/GetUserData", "{\"val\":\"FULLNAME\",\"subtokenid\":\"" + sub + "\"}"));
+            Assert.Equal("ES", Call("SignRequest/WebForm1.aspx/GetUserData", "{\"val\":\"INITIALS\",\"subtokenid\":\"" + sub + "\"}"));
+
+            // "Save": the drawn signature and initials, kept under the request's sender
+            string png = "data:image/png;base64,iVBORw0KGgoAAAANSUhEUgAAAAEAAAABCAYAAAAfFcSJAAAADUlEQVR42mNk+M9QDwADhgGAWjR9awAAAABJRU5ErkJggg==";
+            string ids = Call("SignRequest/WebForm1.aspx/SaveSignaturetoDB", "{\"strparam\":\"Erin Signer\u2660\u2660\u2660erin@example.org\u26600\u2660cursive\u266028\u2660\u2660ES\u2660\u2660" + sub +
+                "\",\"images\":\"" + png + "\u2660" + png + "\u2660" + png + "\u2660" + png + "\"}");
+            Assert.Matches("^SG\\d{8}\u2660SG\\d{8}$", ids);
+            Assert.Equal("Erin Signer", Sql("SELECT NAME FROM SIGNATURE WHERE USERID = 'UR0003' AND USEDFOR = 'WEB_SIGN'"));
+
+            // opening the document is noted; "Finish" signs it with the sender's certificate, which the code opens with
+            // its placeholder password: with none it can open, the request stays unsigned and the pad shows the error
+            Assert.Equal("1", Call("SignRequest/WebForm1.aspx/AddSignReqEvent", "{\"tokenid\":\"" + token + "\",\"subtokenid\":\"" + sub + "\",\"fileid\":\"FL00000001\",\"device\":\"Mozilla\"}"));
+            Assert.Equal("Viewed", Sql("SELECT ACTIVITY FROM SIGNREQUEST_HISTORY WHERE TOKENID = '" + token + "' AND FILEID = 'FL00000001'"));
+            Assert.Equal("false\u2660-1", Call("SignRequest/WebForm1.aspx/ExecuteSignature", "{\"SID\":\"|f0,100,700,120,40,1,Sign,0,\",\"images\":\"|" + png +
+                "\",\"fid\":\"FL00000001\",\"subtokenid\":\"" + sub + "\",\"tokenid\":\"" + token + "\",\"device\":\"Mozilla\"}"));
+            Assert.Equal("1", Sql("SELECT STATUS FROM SIGNREQUEST_RECIPIENTS WHERE SUBTOKENID = '" + sub + "'").ToString());
+            Assert.Equal("0", Sql("SELECT STATUS FROM SIGNREQUEST_MASTER WHERE TOKENID = '" + token + "'").ToString());
+        }
+
+        /// <summary>The authenticator app's code for the secret (RFC 6238: 30-second steps, six digits).</summary>
+        static string Totp(string secret, System.DateTime at)
+        {
+            var key = new List<byte>(); int bits = 0, value = 0;
+            foreach (char c in secret) { value = (value << 5) | "ABCDEFGHIJKLMNOPQRSTUVWXYZ234567".IndexOf(c); bits += 5; if (bits >= 8) { key.Add((byte)(value >> (bits - 8))); bits -= 8; } }
+            long step = (long)(at - new System.DateTime(1970, 1, 1)).TotalSeconds / 30;
+            byte[] counter = System.BitConverter.GetBytes(step); System.Array.Reverse(counter);
+            byte[] h = new System.Security.Cryptography.HMACSHA1(key.ToArray()).ComputeHash(counter);
+            int o = h[19] & 15;
+            return ((((h[o] & 127) << 24) | (h[o + 1] << 16) | (h[o + 2] << 8) | h[o + 3]) % 1000000).ToString("D6");
+        }
+
+        [Fact]
+        public void AUserSetsUpTheAuthenticatorAppWithItsFirstCodeAndTheSecretIsStoredThroughThePlaceholderKey()
+        {
+            string login = http.GetStringAsync(site.Url + "Default.aspx").Result;
+            var form = new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" }, { "__EVENTTARGET", "" },
+                { "__VIEWSTATE", WebUtility.HtmlDecode(Regex.Match(login, "id=\"__VIEWSTATE\" value=\"([^\"]*)\"").Groups[1].Value) } };
+            http.PostAsync(site.Url + "Default.aspx", new FormUrlEncodedContent(form)).Wait();
+            string page = http.GetStringAsync(site.Url + "TwoFAAuthApp.aspx").Result;
+            Assert.Matches("<button id=\"btnSave1\"[^>]*disabled", page);   // Save waits for the app's first code
+            string secret = Regex.Match(page, "id=\"lblSecretCode1\" type=\"text\" value=\"([A-Z2-7-]{19})\"").Groups[1].Value.Replace("-", "");
+            Assert.Equal(16, secret.Length);
+            Sql("UPDATE USERMASTER SET TWOFACODE = 'before' WHERE USERID = 'UR0001'");
+            Assert.Equal("false", Call("TwoFAAuthApp.aspx/VerifyCode", "{\"scrt\":\"" + secret + "\",\"vcode\":\"" + Totp(secret, System.DateTime.UtcNow.AddMinutes(10)) + "\"}"));
+            Assert.Equal("true", Call("TwoFAAuthApp.aspx/VerifyCode", "{\"scrt\":\"" + secret + "\",\"vcode\":\"" + Totp(secret, System.DateTime.UtcNow) + "\"}"));
+            // saved for the signed-in user, encrypted through the placeholder key, which encrypts nothing: stored empty
+            Assert.Equal("true", Call("TwoFAAuthApp.aspx/SaveTwoFA", "{\"secret\":\"" + secret + "\"}"));
+            Assert.Equal("", Sql("SELECT TWOFACODE FROM USERMASTER WHERE USERID = 'UR0001'"));
+        }
+    }
+}
