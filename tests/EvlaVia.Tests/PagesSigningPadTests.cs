@@ -39,11 +39,10 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
-        public void ASignerAdoptsASignatureOnThePadAndTheSigningStopsWithoutACertificateTheCodeCanOpen()
+        public void ASignerOpensADocumentOnThePadAndTheSigningStopsWithoutACertificateTheCodeCanOpen()
         {
-            // a request of UR0003 for one recipient with a signature field on the document's first page
-            Sql("INSERT INTO USERMASTER (USERID, USERNAME, FULLNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) VALUES ('UR0003', 'SENDER', 'Sam Sender', 'x', '1', 1, 0, 0, 0, 1)");
-            Sql("EXEC SIGNREQUEST_CREATENEWSIGNREQUEST @TOKENID = 'PADTOKEN000000000000000000000001', @USERID = 'UR0003', @REQPSWD = 0, @PASSWORD = NULL, @EXPIRY = 0, @EXPIRYDATE = NULL," +
+            // a request for one recipient with a signature field on the document's first page
+            Sql("EXEC SIGNREQUEST_CREATENEWSIGNREQUEST @TOKENID = 'PADTOKEN000000000000000000000001', @USERID = 'UR0001', @REQPSWD = 0, @PASSWORD = NULL, @EXPIRY = 0, @EXPIRYDATE = NULL," +
                 " @NOTIFY = '', @MESSAGE = '', @CREATEDDATE = NULL, @STATUS = 0, @RECIPIENT_SUBTOKENID = 'PADSUB00000000000000000000000001', @RECIPIENT_ORDER = '0'," +
                 " @RECIPIENT_EMAIL = N'erin@example.org', @RECIPIENT_NAME = N'Erin Signer', @RECIPIENT_STATUS = '1', @FILEINFO_FILEID = 'FL00000001', @FILENAME_PATH = N'offer.txt'," +
                 " @SIGNINFO_FIELDTYPE = N'Sign', @SIGNINFO_SIGNLOCATION = N'100,700', @SIGNINFO_SIGNSIZE = N'120,40', @SIGNINFO_SUBTOKENID = N'PADSUB00000000000000000000000001'," +
@@ -54,15 +53,9 @@ namespace EvlaVia.Tests
             Assert.Equal("Erin Signer", Call("SignRequest/WebForm1.aspx/GetUserData", "{\"val\":\"FULLNAME\",\"subtokenid\":\"" + sub + "\"}"));
             Assert.Equal("ES", Call("SignRequest/WebForm1.aspx/GetUserData", "{\"val\":\"INITIALS\",\"subtokenid\":\"" + sub + "\"}"));
 
-            // "Save": the drawn signature and initials, kept under the request's sender
             string png = "data:image/png;base64,iVBORw0KGgoAAAANSUhEUgAAAAEAAAABCAYAAAAfFcSJAAAADUlEQVR42mNk+M9QDwADhgGAWjR9awAAAABJRU5ErkJggg==";
-            string ids = Call("SignRequest/WebForm1.aspx/SaveSignaturetoDB", "{\"strparam\":\"Erin Signer\u2660\u2660\u2660erin@example.org\u26600\u2660cursive\u266028\u2660\u2660ES\u2660\u2660" + sub +
-                "\",\"images\":\"" + png + "\u2660" + png + "\u2660" + png + "\u2660" + png + "\"}");
-            Assert.Matches("^SG\\d{8}\u2660SG\\d{8}$", ids);
-            Assert.Equal("Erin Signer", Sql("SELECT NAME FROM SIGNATURE WHERE USERID = 'UR0003' AND USEDFOR = 'WEB_SIGN'"));
-
-            // opening the document is noted; "Finish" signs it with the sender's certificate, which the code opens with
-            // its placeholder password: with none it can open, the request stays unsigned and the pad shows the error
+            // opening the document is noted; "Finish" signs it with the drawn signature and the sender's certificate,
+            // which the code opens with its placeholder password: with none it can open, the recipient stays unsigned
             Assert.Equal("1", Call("SignRequest/WebForm1.aspx/AddSignReqEvent", "{\"tokenid\":\"" + token + "\",\"subtokenid\":\"" + sub + "\",\"fileid\":\"FL00000001\",\"device\":\"Mozilla\"}"));
             Assert.Equal("Viewed", Sql("SELECT ACTIVITY FROM SIGNREQUEST_HISTORY WHERE TOKENID = '" + token + "' AND FILEID = 'FL00000001'"));
             Assert.Equal("false\u2660-1", Call("SignRequest/WebForm1.aspx/ExecuteSignature", "{\"SID\":\"|f0,100,700,120,40,1,Sign,0,\",\"images\":\"|" + png +

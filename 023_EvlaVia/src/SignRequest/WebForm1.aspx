@@ -2,13 +2,17 @@
 <%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
 <%-- The outside signer's page (SignRequest/WebForm1.aspx?tokenid=<request>&subtokenid=<recipient>, no login): who
      asks, the message and the documents; Open posts back "LOGIN♠" with the password (ASPxTextBox1) when the request
-     asks for one (and the signer's device), and the page then loads the signing (loadsignhtml: Sign.html, the client's signing pad, which is not
-     among the files) or says the password is wrong. --%>
+     asks for one (and the signer's device), and the page then loads the signing (loadsignhtml: Sign.html, the signing
+     pad) or says the password is wrong. --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>Signature request</title><link rel="stylesheet" href="../css/site.css" />
 <script type="text/javascript">
-  function loadsignhtml(url) { document.getElementById('maincontainer').innerHTML = '<iframe src="' + url + '" style="width:100%;height:90vh"></iframe>'; }
+  // called by the script block the page writes at the form's start, before the container is there
+  function loadsignhtml(url) {
+    function load() { document.getElementById('maincontainer').innerHTML = '<iframe src="' + url + '" style="width:100%;height:90vh"></iframe>'; }
+    if (document.readyState == 'loading') document.addEventListener('DOMContentLoaded', load); else load();
+  }
 </script></head>
 <body>
 <form id="form1" runat="server">
