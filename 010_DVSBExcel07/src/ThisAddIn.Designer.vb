@@ -1,15 +1,12 @@
-' The VSTO designer half of ThisAddIn (as 043's holds it inline): the host's Application, the custom task panes, the
-' constructor the host calls and the start sequence that raises Startup; the ribbon object the add-in keeps.
+' The VSTO designer half of ThisAddIn (as 043's holds it inline), shared by the Excel and Word add-ins (012 links
+' it): the custom task panes, the constructor the host calls and the start sequence that raises Startup. The host's
+' Application (its type differs by host) is in each project's ThisAddIn.Host.vb.
 Partial Public NotInheritable Class ThisAddIn
     Inherits Microsoft.Office.Tools.AddInBase
-
-    ' The ribbon is kept as Object, so InvalidateRibbon is a late-bound call.
-    Private ribbonObj As Object
 
 #Region "VSTO generate code"
 
     Friend WithEvents CustomTaskPanes As Microsoft.Office.Tools.CustomTaskPaneCollection
-    Friend WithEvents Application As Microsoft.Office.Interop.Excel.Application
 
 
 
@@ -17,7 +14,7 @@ Partial Public NotInheritable Class ThisAddIn
     System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Never)>
     Public Sub New(ByVal factory As Global.Microsoft.Office.Tools.Factory, ByVal serviceProvider As System.IServiceProvider)
         MyBase.New(factory, serviceProvider, "AddIn", "ThisAddIn")
-        Global.DVSBExcel07.Globals.Factory = factory
+        Globals.Factory = factory
     End Sub
 
     <System.Diagnostics.DebuggerNonUserCodeAttribute(),
@@ -25,8 +22,8 @@ Partial Public NotInheritable Class ThisAddIn
     System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Never)>
     Protected Overrides Sub Initialize()
         MyBase.Initialize()
-        Me.Application = Me.GetHostItem(Of Global.Microsoft.Office.Interop.Excel.Application)(GetType(Global.Microsoft.Office.Interop.Excel.Application), "Application")
-        Global.DVSBExcel07.Globals.ThisAddIn = Me
+        Me.Application = HostApplication()
+        Globals.ThisAddIn = Me
         System.Windows.Forms.Application.EnableVisualStyles()
         Me.InitializeCachedData()
         Me.InitializeControls()
@@ -111,7 +108,7 @@ Partial Public NotInheritable Class ThisAddIn
     System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Tools.Office.ProgrammingModel.dll", "17.0.0.0"),
     System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Never)>
     Private Sub InitializeControls()
-        Me.CustomTaskPanes = Global.DVSBExcel07.Globals.Factory.CreateCustomTaskPaneCollection(Nothing, Nothing, "CustomTaskPanes", "CustomTaskPanes", Me)
+        Me.CustomTaskPanes = Globals.Factory.CreateCustomTaskPaneCollection(Nothing, Nothing, "CustomTaskPanes", "CustomTaskPanes", Me)
     End Sub
 
     <System.Diagnostics.DebuggerNonUserCodeAttribute(),

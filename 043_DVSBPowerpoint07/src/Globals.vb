@@ -15,11 +15,11 @@ Partial Friend NotInheritable Class Globals
     ''' Set once. A second assignment throws NotSupportedException, so the add-in instance cannot be
     ''' swapped.
     ''' </summary>
-    Friend Shared Property ThisAddIn() As Global.DVSBPowerpoint07.ThisAddIn
+    Friend Shared Property ThisAddIn() As ThisAddIn
         Get
             Return _ThisAddIn
         End Get
-        Set(value As Global.DVSBPowerpoint07.ThisAddIn)
+        Set(value As ThisAddIn)
             If (_ThisAddIn Is Nothing) Then
                 _ThisAddIn = value
             Else

@@ -19,7 +19,7 @@ Public Class RibbonDV
     Public Function GetCustomUI(ByVal ribbonID As String) As String Implements IRibbonExtensibility.GetCustomUI
         ' The name must match the embedded resource, with case ignored; if none matches, Nothing
         ' is returned.
-        Return GetResourceText("DVSBPowerpoint07.RibbonDV.xml")
+        Return GetResourceText(GetType(RibbonDV).Namespace & ".RibbonDV.xml")
     End Function
 
     Public Sub Ribbon_Load(ByVal ribbonUI As IRibbonUI)
@@ -293,7 +293,7 @@ Public Class RibbonDV
                     End If
                 End If
             Else
-                Globals.ThisAddIn.Application.ActivePresentation.Save()
+                SaveActiveFile()
             End If
         Catch ex As Exception
             WriteLog(ex.ToString)

@@ -25,7 +25,7 @@ Namespace My.Resources
         Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
-                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("DVSBPowerpoint07.Resources", GetType(Resources).Assembly)
+                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager(GetType(Resources).Assembly.GetName().Name & ".Resources", GetType(Resources).Assembly)
                     resourceMan = temp
                 End If
                 Return resourceMan

@@ -1,0 +1,7 @@
+' PowerPoint's part of RibbonDV (the ribbon's callbacks are 043's RibbonDV.vb, shared by the Excel, Word and PowerPoint
+' add-ins): the Save command's in-place save of the active presentation.
+Partial Public Class RibbonDV
+    Private Sub SaveActiveFile()
+        Globals.ThisAddIn.Application.ActivePresentation.Save()
+    End Sub
+End Class
