@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Imports Microsoft.Win32
 
-' The rows of this project's tests (the fixture itself: ../Shared/SqlServerFixture.vb): an administrator and a user,
+' The rows of the Office add-ins' tests (Excel, Word, PowerPoint, Outlook; the fixture itself: SqlServerFixture.vb): an administrator and a user,
 ' a cabinet with a folder and a profile; the client's settings of the administrator, logged in (LIn), and a process
 ' named as the client (dvClient), which the add-in asks for before each job.
 Partial Public NotInheritable Class SqlServerFixture
