@@ -8,6 +8,7 @@ using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using Microsoft.Office.Core;
+using Microsoft.Office.StandIn;
 
 namespace Microsoft.Office.Interop.Excel
 {
@@ -68,19 +69,10 @@ namespace Microsoft.Office.Interop.Excel
         }
     }
 
-    public class Workbooks : IEnumerable
+    public class Workbooks : HostFiles<Workbook>
     {
         private readonly Application app;
-        private readonly List<Workbook> list = new List<Workbook>();
-        private int untitled;
         internal Workbooks(Application a) { app = a; }
-        internal Workbook Active { get { return list[list.Count - 1]; } }
-        public int Count { get { return list.Count; } }
-        public Workbook this[object index]
-        {
-            get { return index is string ? list.First(w => string.Equals(w.Name, (string)index, StringComparison.OrdinalIgnoreCase)) : list[Convert.ToInt32(index) - 1]; }
-        }
-        public IEnumerator GetEnumerator() { return list.ToList().GetEnumerator(); }
         public Workbook Open(string Filename, object UpdateLinks = null, object ReadOnly = null)
         {
             if (!File.Exists(Filename)) throw new FileNotFoundException("Excel could not open the file.", Filename);
@@ -96,55 +88,39 @@ namespace Microsoft.Office.Interop.Excel
             app.Opened(w);
             return w;
         }
-        internal void Remove(Workbook w) { list.Remove(w); }
         internal void MakeActive(Workbook w) { list.Remove(w); list.Add(w); }
     }
 
-    public class Workbook
+    public class Workbook : HostFile
     {
         private readonly Application app;
-        private string fullName;
-        internal string untitledName;
         internal Window Window = new Window();
-        internal Workbook(Application a, string file)
+        internal Workbook(Application a, string file) : base(file)
         {
-            app = a; fullName = file; Saved = true;
+            app = a;
             CustomDocumentProperties = new DocumentProperties();
             Worksheets = new Sheets(this);
             Worksheets.Add(new Worksheet { Name = "Sheet1" });
         }
-        public string Name { get { return fullName == null ? untitledName : System.IO.Path.GetFileName(fullName); } }
-        public string FullName { get { return fullName ?? untitledName; } }
-        public string Path { get { return fullName == null ? "" : System.IO.Path.GetDirectoryName(fullName); } }
-        public bool Saved { get; set; }
-        public bool ReadOnly { get; internal set; }
         public DocumentProperties CustomDocumentProperties { get; private set; }
         public Sheets Worksheets { get; private set; }
         public Sheets Sheets { get { return Worksheets; } }
-        internal byte[] Content;
         internal Application Application() { return app; }
-        internal byte[] ContentBytes() { return Bytes(); }
 
-        private byte[] Bytes() { return fullName != null && File.Exists(fullName) ? File.ReadAllBytes(fullName) : (Content ?? new byte[0]); }
         public void Save()
         {
             if (app.BeforeSave(this, false)) return;
-            if (fullName == null) throw new InvalidOperationException("An untitled workbook is saved with SaveAs.");
-            File.WriteAllBytes(fullName, Bytes());
-            Saved = true;
+            WriteInPlace("workbook");
         }
         public void SaveAs(object Filename = null, object FileFormat = null, object Password = null, object WriteResPassword = null,
             object ReadOnlyRecommended = null, object CreateBackup = null, XlSaveAsAccessMode AccessMode = XlSaveAsAccessMode.xlNoChange,
             object ConflictResolution = null, object AddToMru = null, object TextCodepage = null, object TextVisualLayout = null, object Local = null)
         {
             if (app.BeforeSave(this, true)) return;
-            var target = System.IO.Path.GetFullPath((string)Filename);
-            File.WriteAllBytes(target, Bytes());
-            fullName = target;
-            Saved = true;
+            WriteAs(Filename);
         }
         public void Activate() { app.Workbooks.MakeActive(this); }
-        public void SaveCopyAs(object Filename = null) { File.WriteAllBytes(System.IO.Path.GetFullPath((string)Filename), Bytes()); }
+        public void SaveCopyAs(object Filename = null) { WriteCopy(Filename); }
         public void Close(object SaveChanges = null, object Filename = null, object RouteWorkbook = null)
         {
             if (app.BeforeClose(this)) return;
@@ -171,7 +147,7 @@ namespace Microsoft.Office.Interop.Excel
         /// <summary>With no arguments: the sheets copied into a new workbook, which becomes the active one.</summary>
         public void Copy(object Before = null, object After = null)
         {
-            owner.Application().Workbooks.Add().Content = owner.ContentBytes();
+            owner.Application().Workbooks.Add().Content = owner.Bytes();
         }
     }
 

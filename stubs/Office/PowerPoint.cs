@@ -7,6 +7,7 @@ using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using Microsoft.Office.Core;
+using Microsoft.Office.StandIn;
 
 namespace Microsoft.Office.Interop.PowerPoint
 {
@@ -54,19 +55,10 @@ namespace Microsoft.Office.Interop.PowerPoint
         }
     }
 
-    public class Presentations : IEnumerable
+    public class Presentations : HostFiles<Presentation>
     {
         private readonly Application app;
-        private readonly List<Presentation> list = new List<Presentation>();
-        private int untitled;
         internal Presentations(Application a) { app = a; }
-        internal Presentation Active { get { return list[list.Count - 1]; } }
-        public int Count { get { return list.Count; } }
-        public Presentation this[object index]
-        {
-            get { return index is string ? list.First(p => string.Equals(p.Name, (string)index, StringComparison.OrdinalIgnoreCase)) : list[Convert.ToInt32(index) - 1]; }
-        }
-        public IEnumerator GetEnumerator() { return list.ToList().GetEnumerator(); }
 
         public Presentation Open(string FileName, MsoTriState ReadOnly = MsoTriState.msoFalse, MsoTriState Untitled = MsoTriState.msoFalse, MsoTriState WithWindow = MsoTriState.msoTrue)
         {
@@ -83,44 +75,18 @@ namespace Microsoft.Office.Interop.PowerPoint
             app.Opened(p);
             return p;
         }
-        internal void Remove(Presentation p) { list.Remove(p); }
     }
 
-    public class Presentation
+    public class Presentation : HostFile
     {
         private readonly Application app;
-        private string fullName;
-        internal Presentation(Application a, string file) { app = a; fullName = file; Saved = true; Window = new DocumentWindow { Presentation = this }; Slides = new Slides(this); }
+        internal Presentation(Application a, string file) : base(file) { app = a; Window = new DocumentWindow { Presentation = this }; Slides = new Slides(this); }
         internal DocumentWindow Window { get; private set; }
-        internal byte[] Content { get; set; }
-
-        internal string untitledName;
-        public string Name { get { return fullName == null ? untitledName : System.IO.Path.GetFileName(fullName); } }
-        public string FullName { get { return fullName ?? Name; } }
-        public string Path { get { return fullName == null ? "" : System.IO.Path.GetDirectoryName(fullName); } }
-        public bool Saved { get; set; }
-        public bool ReadOnly { get; internal set; }
         public Slides Slides { get; private set; }
 
-        private byte[] Bytes() { return fullName != null && File.Exists(fullName) ? File.ReadAllBytes(fullName) : (Content ?? new byte[0]); }
-        public void Save()
-        {
-            if (fullName == null) throw new InvalidOperationException("An untitled presentation is saved with SaveAs.");
-            File.WriteAllBytes(fullName, Bytes());
-            Saved = true;
-        }
-        public void SaveAs(string FileName, PpSaveAsFileType FileFormat = PpSaveAsFileType.ppSaveAsDefault, MsoTriState EmbedTrueTypeFonts = MsoTriState.msoTriStateMixed)
-        {
-            var target = System.IO.Path.GetFullPath(FileName);
-            var b = Bytes();
-            File.WriteAllBytes(target, b);
-            fullName = target;
-            Saved = true;
-        }
-        public void SaveCopyAs(string FileName, PpSaveAsFileType FileFormat = PpSaveAsFileType.ppSaveAsDefault, MsoTriState EmbedTrueTypeFonts = MsoTriState.msoTriStateMixed)
-        {
-            File.WriteAllBytes(System.IO.Path.GetFullPath(FileName), Bytes());
-        }
+        public void Save() { WriteInPlace("presentation"); }
+        public void SaveAs(string FileName, PpSaveAsFileType FileFormat = PpSaveAsFileType.ppSaveAsDefault, MsoTriState EmbedTrueTypeFonts = MsoTriState.msoTriStateMixed) { WriteAs(FileName); }
+        public void SaveCopyAs(string FileName, PpSaveAsFileType FileFormat = PpSaveAsFileType.ppSaveAsDefault, MsoTriState EmbedTrueTypeFonts = MsoTriState.msoTriStateMixed) { WriteCopy(FileName); }
         public void Close()
         {
             if (app.BeforeClose(this)) return;

@@ -7,6 +7,7 @@ using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using Microsoft.Office.Core;
+using Microsoft.Office.StandIn;
 
 namespace Microsoft.Office.Interop.Word
 {
@@ -54,19 +55,10 @@ namespace Microsoft.Office.Interop.Word
         }
     }
 
-    public class Documents : IEnumerable
+    public class Documents : HostFiles<Document>
     {
         private readonly Application app;
-        private readonly List<Document> list = new List<Document>();
-        private int untitled;
         internal Documents(Application a) { app = a; }
-        internal Document Active { get { return list[list.Count - 1]; } }
-        public int Count { get { return list.Count; } }
-        public Document this[object index]
-        {
-            get { return index is string ? list.First(p => string.Equals(p.Name, (string)index, StringComparison.OrdinalIgnoreCase)) : list[Convert.ToInt32(index) - 1]; }
-        }
-        public IEnumerator GetEnumerator() { return list.ToList().GetEnumerator(); }
 
         public Document Open(string FileName, object ConfirmConversions = null, object ReadOnly = null, object AddToRecentFiles = null)
         {
@@ -83,42 +75,19 @@ namespace Microsoft.Office.Interop.Word
             app.Opened(p);
             return p;
         }
-        internal void Remove(Document p) { list.Remove(p); }
     }
 
-    public class Document
+    public class Document : HostFile
     {
         private readonly Application app;
-        private string fullName;
-        internal Document(Application a, string file) { app = a; fullName = file; Saved = true; Window = new Window { Document = this }; rng = new Range(this); }
+        internal Document(Application a, string file) : base(file) { app = a; Window = new Window { Document = this }; rng = new Range(this); }
         internal Window Window { get; private set; }
-        internal byte[] Content { get; set; }
-
-        internal string untitledName;
-        public string Name { get { return fullName == null ? untitledName : System.IO.Path.GetFileName(fullName); } }
-        public string FullName { get { return fullName ?? Name; } }
-        public string Path { get { return fullName == null ? "" : System.IO.Path.GetDirectoryName(fullName); } }
-        public bool Saved { get; set; }
-        public bool ReadOnly { get; internal set; }
         private readonly Range rng;
         public Range Range(object Start = null, object End = null) { return rng; }
 
-        private byte[] Bytes() { return fullName != null && File.Exists(fullName) ? File.ReadAllBytes(fullName) : (Content ?? new byte[0]); }
-        public void Save()
-        {
-            if (fullName == null) throw new InvalidOperationException("An untitled document is saved with SaveAs.");
-            File.WriteAllBytes(fullName, Bytes());
-            Saved = true;
-        }
-        public void SaveAs2(object FileName = null, object FileFormat = null)
-        {
-            var target = System.IO.Path.GetFullPath((string)FileName);
-            var b = Bytes();
-            File.WriteAllBytes(target, b);
-            fullName = target;
-            Saved = true;
-        }
-                public void Close(object SaveChanges = null, object OriginalFormat = null, object RouteDocument = null)
+        public void Save() { WriteInPlace("document"); }
+        public void SaveAs2(object FileName = null, object FileFormat = null) { WriteAs(FileName); }
+        public void Close(object SaveChanges = null, object OriginalFormat = null, object RouteDocument = null)
         {
             if (app.BeforeClose(this)) return;
             app.Documents.Remove(this);
