@@ -1,5 +1,5 @@
-' Excel's part of ThisAddIn's VSTO half (ThisAddIn.Designer.vb, shared with the Word add-in): the host's Application,
-' and the ribbon object the add-in keeps.
+' Excel's part of ThisAddIn's VSTO half (043's ThisAddIn.Designer.vb, shared by the Excel, Word and PowerPoint
+' add-ins): the host's Application, and the ribbon object the add-in keeps.
 Partial Public NotInheritable Class ThisAddIn
     Friend WithEvents Application As Microsoft.Office.Interop.Excel.Application
 

@@ -1,5 +1,5 @@
-' Word's part of ThisAddIn's VSTO half (010's ThisAddIn.Designer.vb, shared by the Excel and Word add-ins): the
-' host's Application.
+' Word's part of ThisAddIn's VSTO half (043's ThisAddIn.Designer.vb, shared by the Excel, Word and PowerPoint
+' add-ins): the host's Application.
 Partial Public NotInheritable Class ThisAddIn
     Friend WithEvents Application As Microsoft.Office.Interop.Word.Application
 

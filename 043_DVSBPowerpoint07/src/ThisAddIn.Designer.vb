@@ -1,6 +1,6 @@
-' The VSTO designer half of ThisAddIn (as 043's holds it inline), shared by the Excel and Word add-ins (012 links
-' it): the custom task panes, the constructor the host calls and the start sequence that raises Startup. The host's
-' Application (its type differs by host) is in each project's ThisAddIn.Host.vb.
+' The VSTO designer half of ThisAddIn, shared by the Excel, Word and PowerPoint add-ins (010 and 012 link it): the
+' custom task panes, the constructor the host calls and the start sequence that raises Startup. The host's Application
+' (its type differs by host) is in each project's ThisAddIn.Host.vb.
 Partial Public NotInheritable Class ThisAddIn
     Inherits Microsoft.Office.Tools.AddInBase
 
