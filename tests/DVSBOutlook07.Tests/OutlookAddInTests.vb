@@ -44,29 +44,7 @@ Public Class OutlookAddInTests
 
     ' A ribbon button whose job hands files to 009's import dialog, which files them into the folder picked.
     Private Function Import(ByVal button As String) As Boolean
-        Return Import(Sub() explorer.Click(button), Nothing)
-    End Function
-
-    Private Function Import(ByVal job As Action, ByVal more As Action(Of Boxes)) As Boolean
-        Dim shown As Boolean = False
-        Using bx As New Boxes
-            If more IsNot Nothing Then more(bx)
-            bx.On(Of frmAddFileFolder)(Sub(f)
-                                           shown = True
-                                           Using b2 As New Boxes
-                                               b2.On(Of OpenVault.frmOpenvault)(Sub(ov)
-                                                                                    ov.arrIDPath.Add("CB00000001\FD00000001")
-                                                                                    ov.arrNamePath.Add("Repository\Main\Letters")
-                                                                                    ov.DialogResult = DialogResult.OK
-                                                                                End Sub)
-                                               f.cmdPath.PerformClick(f.cmdPath.Properties.Buttons(0))
-                                           End Using
-                                           f.PropProf.ProfileId = "PR0001"
-                                           f.cmdImport.PerformClick()
-                                       End Sub)
-            job()
-        End Using
-        Return shown
+        Return ImportDialog.Import(Sub() explorer.Click(button), Nothing)
     End Function
 
     Private Shared Function Document(ByVal name As String) As Byte()
@@ -99,7 +77,7 @@ Public Class OutlookAddInTests
         MainModule.objUserDefaults.SetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.SaveToMelranexFlag, True)
         Try
             Dim m As Outlook.MailItem = Mail("me@example.org", "Offer", "bob@example.net")
-            Assert.True(Import(Sub() m.Send(), Sub(bx) bx.On(Of frmSavetoDV)(Sub(f) Boxes.Find(Of DevExpress.XtraEditors.SimpleButton)(f, "btnSave").PerformClick())))
+            Assert.True(ImportDialog.Import(Sub() m.Send(), Sub(bx) bx.On(Of frmSavetoDV)(Sub(f) Boxes.Find(Of DevExpress.XtraEditors.SimpleButton)(f, "btnSave").PerformClick())))
             Assert.NotNull(Document("Offer.msg"))
         Finally
             MainModule.objUserDefaults.SetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.SaveToMelranexFlag, False)
@@ -140,13 +118,13 @@ Public Class OutlookAddInTests
                                                                                    Boxes.Find(Of DevExpress.XtraEditors.SimpleButton)(f, "btnAddIgnoreList").PerformClick()
                                                                                End Sub)
             Dim m As Outlook.MailItem = Mail("me@example.org", "Offer", "offers@spam.example")
-            Assert.False(Import(Sub() m.Send(), addToList))
+            Assert.False(ImportDialog.Import(Sub() m.Send(), addToList))
             Assert.Equal(0, prompts)
             m = Mail("me@example.org", "Lunch", "bob@example.net")
-            Import(Sub() m.Send(), addToList)
+            ImportDialog.Import(Sub() m.Send(), addToList)
             Assert.Equal(1, prompts)
             Assert.Equal(1, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM OUTLOOK_IGNORELIST WHERE EMAILID='bob@example.net'")))
-            Import(Sub() m.Send(), addToList)
+            ImportDialog.Import(Sub() m.Send(), addToList)
             Assert.Equal(1, prompts)
             Assert.Null(Document("Lunch.msg"))
         Finally

@@ -3,7 +3,7 @@ Imports Microsoft.Win32
 
 ' The rows of the Office add-ins' tests (Excel, Word, PowerPoint, Outlook; the fixture itself: SqlServerFixture.vb): an administrator and a user,
 ' a cabinet with a folder and a profile; the client's settings of the administrator, logged in (LIn), and a process
-' named as the client (dvClient), which the add-in asks for before each job.
+' named as the client (dvClient), which the add-in asks for before each job; the user's part in 009's import dialog.
 Partial Public NotInheritable Class SqlServerFixture
     Private client As Diagnostics.Process
 
@@ -34,3 +34,29 @@ Partial Public NotInheritable Class SqlServerFixture
         client.Kill()
     End Sub
 End Class
+
+' The user's part in 009's import dialog, which an add-in's job opens: the folder of the seed picked in the repository
+' dialog, its profile chosen, Import pressed. True when the dialog was shown.
+Friend Module ImportDialog
+    Function Import(ByVal job As Action, ByVal more As Action(Of Boxes)) As Boolean
+        Dim shown As Boolean = False
+        Using bx As New Boxes
+            If more IsNot Nothing Then more(bx)
+            bx.On(Of DVImport.frmAddFileFolder)(Sub(f)
+                                                    shown = True
+                                                    Using b2 As New Boxes
+                                                        b2.On(Of OpenVault.frmOpenvault)(Sub(ov)
+                                                                                             ov.arrIDPath.Add("CB00000001\FD00000001")
+                                                                                             ov.arrNamePath.Add("Repository\Main\Letters")
+                                                                                             ov.DialogResult = Windows.Forms.DialogResult.OK
+                                                                                         End Sub)
+                                                        f.cmdPath.PerformClick(f.cmdPath.Properties.Buttons(0))
+                                                    End Using
+                                                    f.PropProf.ProfileId = "PR0001"
+                                                    f.cmdImport.PerformClick()
+                                                End Sub)
+            job()
+        End Using
+        Return shown
+    End Function
+End Module

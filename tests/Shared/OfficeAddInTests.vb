@@ -47,21 +47,7 @@ Public MustInherit Class OfficeAddInTests
     ' Save to Melranex on the open file: 009's import dialog files it into the folder picked.
     Private Function SaveFile(ByVal name As String, ByVal text As String) As String
         Files.Open(NewFile(name, text))
-        Using bx As New Boxes
-            bx.On(Of frmAddFileFolder)(Sub(f)
-                                           Using b2 As New Boxes
-                                               b2.On(Of OpenVault.frmOpenvault)(Sub(ov)
-                                                                                    ov.arrIDPath.Add("CB00000001\FD00000001")
-                                                                                    ov.arrNamePath.Add("Repository\Main\Letters")
-                                                                                    ov.DialogResult = DialogResult.OK
-                                                                                End Sub)
-                                               f.cmdPath.PerformClick(f.cmdPath.Properties.Buttons(0))
-                                           End Using
-                                           f.PropProf.ProfileId = "PR0001"
-                                           f.cmdImport.PerformClick()
-                                       End Sub)
-            ribbon.Click("btnSaveAsDV")
-        End Using
+        ImportDialog.Import(Sub() ribbon.Click("btnSaveAsDV"), Nothing)
         Return CStr(SqlServerFixture.Scalar("SELECT FILEID FROM CONTAINER WHERE FILENAME=@p0", name))
     End Function
 
