@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports Autodesk.Windows
 Imports DVImport
 
@@ -34,27 +33,17 @@ Public Class MelranexAutocadPluginTests
     ' Presses the button named; the repository dialog, when it opens, picks the document fileId (in FD00000001).
     Private Shared Function Press(ByVal text As String, Optional ByVal fileId As String = Nothing) As List(Of String)
         Dim btn As RibbonButton = Buttons().Single(Function(b) b.Text = text)
-        Using bx As New Boxes
-            bx.On(Of frmAddFileFolder)(Sub(f)
-                                           Using b2 As New Boxes
-                                               b2.On(Of OpenVault.frmOpenvault)(Sub(ov)
-                                                                                    ov.arrIDPath.Add("CB00000001\FD00000001")
-                                                                                    ov.arrNamePath.Add("Repository\Main\Drawings")
-                                                                                    ov.DialogResult = DialogResult.OK
-                                                                                End Sub)
-                                               GetType(frmAddFileFolder).GetMethod("cmdPath_ButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).Invoke(f, {f.cmdPath, Nothing})
-                                           End Using
-                                           f.PropProf.ProfileId = "PR0001"
-                                           f.cmdImport.PerformClick()
-                                       End Sub)
-            If fileId IsNot Nothing Then bx.On(Of OpenVault.frmOpenvault)(Sub(ov)
-                                                                              ov.arrIDPath.Add("CB00000001\FD00000001\" & fileId)
-                                                                              ov.arrNamePath.Add("Repository\Main\Drawings\x.dwg")
-                                                                              ov.DialogResult = DialogResult.OK
-                                                                          End Sub)
-            btn.CommandHandler.Execute(btn)
-            Return bx.Texts
-        End Using
+        Dim texts As List(Of String) = Nothing
+        ImportDialog.Import(Sub() btn.CommandHandler.Execute(btn),
+                            Sub(bx)
+                                texts = bx.Texts
+                                If fileId IsNot Nothing Then bx.On(Of OpenVault.frmOpenvault)(Sub(ov)
+                                                                                                  ov.arrIDPath.Add("CB00000001\FD00000001\" & fileId)
+                                                                                                  ov.arrNamePath.Add("Repository\Main\Documents\x.dwg")
+                                                                                                  ov.DialogResult = DialogResult.OK
+                                                                                              End Sub)
+                            End Sub)
+        Return texts
     End Function
 
     Private Function OpenDrawing(ByVal name As String, ByVal content As String) As String

@@ -56,7 +56,7 @@ Public MustInherit Class OfficeAddInTests
         Using bx As New Boxes
             bx.On(Of OpenVault.frmOpenvault)(Sub(ov)
                                                  ov.arrIDPath.Add("CB00000001\FD00000001\" & id)
-                                                 ov.arrNamePath.Add("Repository\Main\Letters\" & name)
+                                                 ov.arrNamePath.Add("Repository\Main\Documents\" & name)
                                                  ov.DialogResult = DialogResult.OK
                                              End Sub)
             ribbon.Click("btnCheckout")

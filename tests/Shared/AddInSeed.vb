@@ -1,9 +1,10 @@
 Imports System.Data.SqlClient
 Imports Microsoft.Win32
 
-' The rows of the Office add-ins' tests (Excel, Word, PowerPoint, Outlook; the fixture itself: SqlServerFixture.vb): an administrator and a user,
-' a cabinet with a folder and a profile; the client's settings of the administrator, logged in (LIn), and a process
-' named as the client (dvClient), which the add-in asks for before each job; the user's part in 009's import dialog.
+' The rows of the add-ins' tests (Excel, Word, PowerPoint, Outlook, AutoCAD; the fixture itself: SqlServerFixture.vb):
+' an administrator and a user, a cabinet with a folder and a profile; the client's settings of the administrator,
+' logged in (LIn), and a process named as the client (dvClient), which an add-in asks for before each job; the user's
+' part in 009's import dialog.
 Partial Public NotInheritable Class SqlServerFixture
     Private client As Diagnostics.Process
 
@@ -12,7 +13,7 @@ Partial Public NotInheritable Class SqlServerFixture
             "INSERT INTO USERMASTER (USERID,USERNAME,FULLNAME,DELFLAG) VALUES ('UR0001','admin','Admin User','1'),('UR0002','mia','Mia','1')",
             "INSERT INTO GROUPMASTER (GROUPID,GROUPNAME) VALUES ('GR0001','Administrators')",
             "INSERT INTO USERGROUP (GROUPID,USERID) VALUES ('GR0001','UR0001')",
-            "INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME,FOLDERHEADER) VALUES ('CB00000001','Main','0'),('FD00000001','Letters','CB00000001')",
+            "INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME,FOLDERHEADER) VALUES ('CB00000001','Main','0'),('FD00000001','Documents','CB00000001')",
             "INSERT INTO PROFILE (PROFILEID,PROFILENAME) VALUES ('PR0001','General')"}
             Exec(c, sql)
         Next
@@ -31,7 +32,7 @@ Partial Public NotInheritable Class SqlServerFixture
     End Sub
 
     Private Sub Stopping()
-        client.Kill()
+        If Not client.HasExited Then client.Kill()
     End Sub
 End Class
 
@@ -47,7 +48,7 @@ Friend Module ImportDialog
                                                     Using b2 As New Boxes
                                                         b2.On(Of OpenVault.frmOpenvault)(Sub(ov)
                                                                                              ov.arrIDPath.Add("CB00000001\FD00000001")
-                                                                                             ov.arrNamePath.Add("Repository\Main\Letters")
+                                                                                             ov.arrNamePath.Add("Repository\Main\Documents")
                                                                                              ov.DialogResult = Windows.Forms.DialogResult.OK
                                                                                          End Sub)
                                                         f.cmdPath.PerformClick(f.cmdPath.Properties.Buttons(0))
