@@ -20,5 +20,13 @@
       __doPostBack('', (l.value == '0' ? 'SAVETHEME\u2666\u2666' : 'UPDATETHEME\u2666\u2666') + d);
     }
     function DisplayMessages(m) { document.getElementById('idMessage').textContent = m; }
+    // the code's messages also show or hide the Copy/Delete buttons and set the name box through $(...)
+    window.$ = window.$ || function (sel) {
+      var l = document.querySelectorAll(sel), o = {
+        removeClass: function () { return o; },
+        addClass: function (c) { l.forEach(function (e) { e.style.display = c == 'hide' ? 'none' : ''; }); return o; },
+        val: function (v) { l.forEach(function (e) { e.value = v; }); return o; } };
+      return o;
+    };
   </script>
 </asp:Content>
