@@ -69,6 +69,9 @@ namespace EvlaVia.Tests
             string list = WebUtility.HtmlDecode(Get("eForms/eFormHome.aspx"));
             Assert.Contains("data-key=\"" + id + "\"", list);
             Assert.Contains("Leave request", list);
+            // its category deleted, the form stays without one
+            Assert.DoesNotContain(">Leave forms<", Post("eForms/eFormHome.aspx", list, "__EVENTARGUMENT", "DELETECAT\u2660\u2660Leave forms\u2660" + category));
+            Assert.Equal(System.DBNull.Value, Sql("SELECT CATEGORYID FROM WEBEFORM_MASTER WHERE EFORMID = '" + id + "'"));
         }
 
         [Fact]
@@ -87,6 +90,10 @@ namespace EvlaVia.Tests
             string list = WebUtility.HtmlDecode(Get("eForms/Reports.aspx"));
             Assert.Contains("data-key=\"" + rid + "\"", list);
             Assert.Contains("Claims by month", list);
+            // a second report of that name for the form is refused
+            Assert.Contains("A report with this name already exists.", Post("eForms/Reports.aspx", list, "__EVENTARGUMENT", "NEWREPORT\u2660\u2660Claims by month\u2660again",
+                "ctl00$ContentPlaceHolder1$idFormName", "WE00000241"));
+            Assert.Equal(1, (int)Sql("SELECT COUNT(*) FROM WEBEFORM_REPORTS WHERE EFORMID = 'WE00000241'"));
         }
 
         [Fact]
