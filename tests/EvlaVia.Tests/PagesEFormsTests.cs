@@ -97,6 +97,17 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void ATakenFormNameIsRefusedInAScriptThatRuns()
+        {
+            Login("ADMIN");
+            string home = Get("eForms/eFormHome.aspx");
+            Send("eForms/eFormHome.aspx", home, "__EVENTARGUMENT", "NAMEDESC\u2660Travel claim\u2660Trips");
+            string refused = Post("eForms/eFormHome.aspx", Get("eForms/eFormHome.aspx"), "__EVENTARGUMENT", "NAMEDESC\u2660Travel claim\u2660again");
+            // the code's script has no closing ";": it must end its line before the framework's start, else the block fails
+            Assert.Matches("showValidationMessage\\('An e-form with this name already exists.'\\)\\s*\\n\\s*Sys\\.Application\\.initialize\\(\\);", refused);
+        }
+
+        [Fact]
         public void AThemeIsSavedAndASecondOfTheSameNameRefused()
         {
             Login("ADMIN");

@@ -147,6 +147,9 @@ namespace EvlaVia
             if (page != null)
             {
                 page.PreInit += new EventHandler(page_PreInit);
+                // Mono's ScriptManager writes its Sys.Application.initialize() into the block of the page's startup scripts
+                // (which the code ends without ";"): a line break after the page's own keeps that block valid
+                page.PreRenderComplete += (s, a) => { if (System.Web.UI.ScriptManager.GetCurrent(page) != null) page.ClientScript.RegisterStartupScript(typeof(Global), "EndOfPageScripts", "\n", true); };
 
             }
         }
