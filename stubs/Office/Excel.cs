@@ -76,7 +76,7 @@ namespace Microsoft.Office.Interop.Excel
         public Workbook Open(string Filename, object UpdateLinks = null, object ReadOnly = null)
         {
             if (!File.Exists(Filename)) throw new FileNotFoundException("Excel could not open the file.", Filename);
-            var w = new Workbook(app, Path.GetFullPath(Filename)) { ReadOnly = ReadOnly is bool && (bool)ReadOnly };
+            var w = new Workbook(app, HostFile.Given(Filename)) { ReadOnly = ReadOnly is bool && (bool)ReadOnly };
             list.Add(w);
             app.Opened(w);
             return w;

@@ -16,9 +16,10 @@ namespace Microsoft.Office.StandIn
         internal byte[] Content;
         protected HostFile(string file) { fullName = file; Saved = true; }
 
-        public string Name { get { return fullName == null ? untitledName : System.IO.Path.GetFileName(fullName); } }
+        // The name as the add-in gave it (a host reports a file by the path it opened): split on '\\' and '/' alike.
+        public string Name { get { return fullName == null ? untitledName : fullName.Substring(fullName.LastIndexOfAny(new[] { '\\', '/' }) + 1); } }
         public string FullName { get { return fullName ?? Name; } }
-        public string Path { get { return fullName == null ? "" : System.IO.Path.GetDirectoryName(fullName); } }
+        public string Path { get { return fullName == null ? "" : fullName.Substring(0, Math.Max(fullName.LastIndexOfAny(new[] { '\\', '/' }), 0)); } }
         public bool Saved { get; set; }
         public bool ReadOnly { get; internal set; }
 
@@ -33,11 +34,13 @@ namespace Microsoft.Office.StandIn
         /// <summary>SaveAs: the file written under the new name, which it takes.</summary>
         internal void WriteAs(object fileName)
         {
-            var target = System.IO.Path.GetFullPath((string)fileName);
+            var target = Given((string)fileName);
             File.WriteAllBytes(target, Bytes());
             fullName = target;
             Saved = true;
         }
+        /// <summary>A file's name as the host keeps it: as given when rooted, else made full.</summary>
+        internal static string Given(string file) { return System.IO.Path.IsPathRooted(file) ? file : System.IO.Path.GetFullPath(file); }
         internal void WriteCopy(object fileName) { File.WriteAllBytes(System.IO.Path.GetFullPath((string)fileName), Bytes()); }
     }
 

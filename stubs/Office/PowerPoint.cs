@@ -63,7 +63,7 @@ namespace Microsoft.Office.Interop.PowerPoint
         public Presentation Open(string FileName, MsoTriState ReadOnly = MsoTriState.msoFalse, MsoTriState Untitled = MsoTriState.msoFalse, MsoTriState WithWindow = MsoTriState.msoTrue)
         {
             if (!File.Exists(FileName)) throw new FileNotFoundException("PowerPoint could not open the file.", FileName);
-            var p = new Presentation(app, Path.GetFullPath(FileName)) { ReadOnly = ReadOnly == MsoTriState.msoTrue };
+            var p = new Presentation(app, HostFile.Given(FileName)) { ReadOnly = ReadOnly == MsoTriState.msoTrue };
             list.Add(p);
             app.Opened(p);
             return p;

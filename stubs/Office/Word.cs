@@ -63,7 +63,7 @@ namespace Microsoft.Office.Interop.Word
         public Document Open(string FileName, object ConfirmConversions = null, object ReadOnly = null, object AddToRecentFiles = null)
         {
             if (!File.Exists(FileName)) throw new FileNotFoundException("Word could not open the file.", FileName);
-            var p = new Document(app, Path.GetFullPath(FileName)) { ReadOnly = ReadOnly is bool && (bool)ReadOnly };
+            var p = new Document(app, HostFile.Given(FileName)) { ReadOnly = ReadOnly is bool && (bool)ReadOnly };
             list.Add(p);
             app.Opened(p);
             return p;

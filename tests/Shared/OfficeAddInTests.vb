@@ -93,6 +93,21 @@ Public MustInherit Class OfficeAddInTests
         SqlServerFixture.Scalar("DELETE FROM CONTAINER")
     End Sub
 
+    ' Save on the checked-out copy (the ribbon's Save) saves it in place: nothing new is filed, it stays checked out.
+    <Fact>
+    Public Sub SaveOnTheCheckedOutCopySavesItInPlace()
+        Dim id As String = SaveFile("draft" & Ext, "draft v1")
+        ActiveFile.Close()
+        CheckOut(id, "draft" & Ext)
+        ActiveFile.Saved = False
+        Assert.False(ImportDialog.Import(Sub() ribbon.Click("btnSave"), Nothing))
+        Assert.True(CBool(ActiveFile.Saved))
+        Assert.Equal(1, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM CONTAINER")))
+        Assert.Equal("UR0001", CStr(SqlServerFixture.Scalar("SELECT CHECKOUTBY FROM CONTAINER WHERE FILEID=@p0", id)))
+        ActiveFile.Close()
+        SqlServerFixture.Scalar("DELETE FROM CONTAINER")
+    End Sub
+
     <Fact>
     Public Sub UndoCheckOutReleasesTheFileUnchanged()
         Dim id As String = SaveFile("memo" & Ext, "memo v1")
