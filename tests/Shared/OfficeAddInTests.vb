@@ -93,14 +93,26 @@ Public MustInherit Class OfficeAddInTests
         SqlServerFixture.Scalar("DELETE FROM CONTAINER")
     End Sub
 
-    ' Save on the checked-out copy (the ribbon's Save) saves it in place: nothing new is filed, it stays checked out.
+    ' Save (the host's command, taken over when the server's MSOFFICESAVEOVERRIDE is on; the add-in reads it at its
+    ' start) on the checked-out copy is left to the host, in place: nothing new is filed, the copy stays checked out.
     <Fact>
     Public Sub SaveOnTheCheckedOutCopySavesItInPlace()
         Dim id As String = SaveFile("draft" & Ext, "draft v1")
         ActiveFile.Close()
         CheckOut(id, "draft" & Ext)
-        ActiveFile.Saved = False
-        Assert.False(ImportDialog.Import(Sub() ribbon.Click("btnSave"), Nothing))
+        Dim override As Reflection.FieldInfo = addin.GetType().Assembly.GetType(addin.GetType().Namespace & ".ModMain").GetField("blnMSOfficeSaveOverride")
+        Dim cancel As Boolean = True
+        override.SetValue(Nothing, True)
+        Try
+            ActiveFile.Saved = False
+            Assert.False(ImportDialog.Import(Sub()
+                                                 cancel = ribbon.Click("FileSave")
+                                                 If Not cancel Then ActiveFile.Save()
+                                             End Sub, Nothing))
+        Finally
+            override.SetValue(Nothing, False)
+        End Try
+        Assert.False(cancel)
         Assert.True(CBool(ActiveFile.Saved))
         Assert.Equal(1, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM CONTAINER")))
         Assert.Equal("UR0001", CStr(SqlServerFixture.Scalar("SELECT CHECKOUTBY FROM CONTAINER WHERE FILEID=@p0", id)))
