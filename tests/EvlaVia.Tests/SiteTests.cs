@@ -58,7 +58,7 @@ namespace EvlaVia.Tests
             string cabinet = Post("Main.aspx", root, new Dictionary<string, string> { { "__EVENTTARGET", "" }, { "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##" }, { "TreeMain", "FD00000001|0" } }).Content.ReadAsStringAsync().Result;
             Assert.Matches("<td[^>]*>offer.txt</td>", cabinet);
             // the explorer finds the database objects its menus and grid read (else their errors come up as messages),
-            // and its menus keep their state over the post-backs: the admin's e-form item, its licence refused, stays hidden
+            // and its menus keep their state over the post-backs: the admin's e-form and e-mail sender items, their licences refused, stay hidden
             foreach (string page in new[] { main, cabinet })
             {
                 Assert.DoesNotContain("Could not find stored procedure", page);
@@ -66,6 +66,7 @@ namespace EvlaVia.Tests
             }
             Assert.DoesNotContain("data-item-name=\"TIEforms\"", main);
             Assert.DoesNotContain("data-item-name=\"TIEforms\"", cabinet);
+            Assert.DoesNotContain("data-item-name=\"TIEmailSender\"", main);
             // a click on the file's row selects it; the grid still lists the cabinet's files
             string selected = Post("Main.aspx", cabinet, new Dictionary<string, string> { { "__EVENTTARGET", "GrdMain" }, { "__EVENTARGUMENT", "SELECT|0" }, { "TreeMain", "FD00000001|0" } }).Content.ReadAsStringAsync().Result;
             Assert.Matches("<td[^>]*>offer.txt</td>", selected);

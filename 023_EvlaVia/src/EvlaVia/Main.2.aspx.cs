@@ -88,6 +88,7 @@ namespace EvlaVia
                     UpdateContextMenu("");
                     GenerateEFormMenu();
                     ShowEFormMenu();
+                    ShowEmailReminderJobsMenu();
                     fillReportUser();
                     fillprofile();
                     DataTable dtCat = objDB.cmdDataTable("SELECT CATEGORYID, CATEGORYNAME FROM REPORT_CATEGORY");

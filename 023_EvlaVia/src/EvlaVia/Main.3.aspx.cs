@@ -135,7 +135,8 @@ namespace EvlaVia
         {
             try
             {
-                bool IncludeEmailReminderJobs = Convert.ToBoolean(clsSocket.EMAILREMINDERJOBS_KEY().Split(',')[1]);
+                string jobsKey = clsSocket.EMAILREMINDERJOBS_KEY();   // "false" when the file server refuses the licence
+                bool IncludeEmailReminderJobs = jobsKey != "false" && Convert.ToBoolean(jobsKey.Split(',')[1]);
                 DevExpress.Web.MenuItem TIAdmin = null;
                 foreach (DevExpress.Web.MenuItem item in ToolbarMain.Items)
                 {
