@@ -38,15 +38,7 @@ namespace EvlaVia.Tests
             return content;
         }
 
-        void Sql(string sql)
-        {
-            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
-            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
-            {
-                c.Open();
-                new System.Data.SqlClient.SqlCommand(sql, c).ExecuteNonQuery();
-            }
-        }
+        void Sql(string sql) => site.Sql(sql);
 
         // The rows a test adds have IDs of their own range, above the ones other tests add and far apart (the program
         // numbers a new file or folder as the highest ID plus one).

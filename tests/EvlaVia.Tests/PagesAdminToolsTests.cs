@@ -9,42 +9,9 @@ namespace EvlaVia.Tests
     /// <summary>The administration tools over HTTP: find duplicates, files count by folder, the e-mail configuration
     /// and the two-factor step of the login.</summary>
     [Collection("site")]
-    public class PagesAdminToolsTests
+    public class PagesAdminToolsTests : SitePage
     {
-        readonly SiteFixture site;
-        readonly HttpClient http;
-        public PagesAdminToolsTests(SiteFixture site)
-        {
-            this.site = site;
-            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer(), AllowAutoRedirect = false }) { Timeout = System.TimeSpan.FromMinutes(5) };
-            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
-        }
-
-        object Sql(string sql)
-        {
-            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
-            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
-            {
-                c.Open();
-                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
-            }
-        }
-
-        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
-
-        HttpResponseMessage Post(string page, string html, Dictionary<string, string> values)
-        {
-            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
-            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
-            return http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result;
-        }
-        string PostText(string page, string html, Dictionary<string, string> values) { return Post(page, html, values).Content.ReadAsStringAsync().Result; }
-
-        HttpResponseMessage Login()
-        {
-            string page = http.GetStringAsync(site.Url + "Default.aspx").Result;
-            return Post("Default.aspx", page, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
-        }
+        public PagesAdminToolsTests(SiteFixture site) : base(site, redirect: false) { }
 
         [Fact]
         public void AnAdministratorFindsTheFilesThatShareANameOrASizeUnderAFolder()
@@ -56,14 +23,14 @@ namespace EvlaVia.Tests
             Login();
             string form = http.GetStringAsync(site.Url + "FindDuplicates.aspx").Result;
             var byName = new Dictionary<string, string> { { "__EVENTARGUMENT", "FIND" }, { "rbtnDuplicateBy", "0" } };
-            string names = WebUtility.HtmlDecode(PostText("FindDuplicates.aspx", form, byName));
+            string names = WebUtility.HtmlDecode(Post("FindDuplicates.aspx", form, byName));
             Assert.Matches("<td[^>]*>offer.txt</td>", names);                 // Contracts\offer.txt and Contracts\Archive\OFFER.TXT
             Assert.Matches("<td[^>]*>OFFER.TXT</td><td[^>]*>70001</td>(<td[^>]*>[^<]*</td>)?<td[^>]*>Contracts\\\\Archive</td>", names);
             Assert.DoesNotContain("lease-a.pdf", names);
             Assert.DoesNotContain("70003", names);                            // a deleted file is no duplicate
             // by size: the two leases; a folder chosen first narrows the search to it
-            string chosen = PostText("FindDuplicates.aspx", form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SearchFromFolder##FD00000241##Archive" } });
-            string sizes = PostText("FindDuplicates.aspx", chosen, new Dictionary<string, string> { { "__EVENTARGUMENT", "FIND" }, { "rbtnDuplicateBy", "1" } });
+            string chosen = Post("FindDuplicates.aspx", form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SearchFromFolder##FD00000241##Archive" } });
+            string sizes = Post("FindDuplicates.aspx", chosen, new Dictionary<string, string> { { "__EVENTARGUMENT", "FIND" }, { "rbtnDuplicateBy", "1" } });
             Assert.Contains("lease-a.pdf", sizes);
             Assert.Contains("lease-b.pdf", sizes);
             Assert.DoesNotContain("OFFER.TXT", sizes);
@@ -89,7 +56,7 @@ namespace EvlaVia.Tests
             Login();
             string form = http.GetStringAsync(site.Url + "EmailConfiguaration.aspx").Result;
             Assert.Contains("name=\"txtSMTPName\"", form);
-            string saved = PostText("EmailConfiguaration.aspx", form, new Dictionary<string, string> {
+            string saved = Post("EmailConfiguaration.aspx", form, new Dictionary<string, string> {
                 { "__EVENTARGUMENT", "btnSaveSMTPclick" }, { "txtSenderName", "Vault" }, { "txtSender", "vault@example.org" },
                 { "txtSMTPName", "127.0.0.1" }, { "txtPortNo", "2525" }, { "txtDisplayName", "Vault" }, { "txtSMTPUserName", "vault" }, { "txtSMTPPwd", "pw" } });
             Assert.Contains("The e-mail settings have been saved.", saved);
@@ -131,16 +98,16 @@ namespace EvlaVia.Tests
             var values = new Dictionary<string, string> { { "__EVENTARGUMENT", "CalculateDisposeDate" },
                 { "HdnFolderID", "{\"FDID\":\"FD00000001\"}" }, { "txtName", "Lease box 7" }, { "txtDesc", "Signed leases" }, { "cmbRecordSeries", "RS00000701" },
                 { "dtBaseDate", "2024-03-15" }, { "txtVolume", "2" } };
-            string dated = PostText(page, form, new Dictionary<string, string>(values));
+            string dated = Post(page, form, new Dictionary<string, string>(values));
             string disposal = Regex.Match(dated, "value=\"([^\"]*)\" name=\"txtDispDate\"").Groups[1].Value;
             Assert.Equal(new System.DateTime(2031, 3, 15), System.DateTime.Parse(disposal, System.Globalization.CultureInfo.GetCultureInfo("en-US")));   // seven years on
             Assert.Matches("<option value=\"RS00000701\" selected=\"selected\">\\s*Leases\\s*</option>", dated);   // the series chosen still shows by its title
             values["__EVENTARGUMENT"] = "ValidateCustomFields";
             values["txtDispDate"] = disposal;
             // the required custom field is asked for first
-            Assert.Contains("RequireFieldMsg('Shelf value required.", PostText(page, dated, new Dictionary<string, string>(values)));
+            Assert.Contains("RequireFieldMsg('Shelf value required.", Post(page, dated, new Dictionary<string, string>(values)));
             values[shelf] = "701";
-            Assert.Contains("parent.update_folder();", PostText(page, dated, new Dictionary<string, string>(values)));
+            Assert.Contains("parent.update_folder();", Post(page, dated, new Dictionary<string, string>(values)));
             string id = (string)Sql("SELECT FILEID FROM CONTAINER WHERE FILENAME = 'Lease box 7' AND FOLDERID = 'FD00000001' AND DOCUMENTTYPE = '1'");
             Assert.NotNull(id);
             Assert.Equal("RS00000701", Sql("SELECT SERIESID FROM RTNRECORDS WHERE FILEID = '" + id + "'"));
@@ -148,7 +115,7 @@ namespace EvlaVia.Tests
             Assert.Equal("A-1", Sql("SELECT CUSTFIELDVALUE FROM RTNRECORDCFVALUES WHERE FILEID = '" + id + "' AND CUSTFIELDID = 'CF00000701'"));   // the value picked, by its text
             // a second record of the same name (any case) in the folder is refused
             values["txtName"] = "LEASE BOX 7";
-            Assert.Contains("A record named \\u0027LEASE BOX 7\\u0027 already exists in this folder.", PostText(page, dated, new Dictionary<string, string>(values)));
+            Assert.Contains("A record named \\u0027LEASE BOX 7\\u0027 already exists in this folder.", Post(page, dated, new Dictionary<string, string>(values)));
             Assert.Equal(1, (int)Sql("SELECT COUNT(*) FROM CONTAINER WHERE UPPER(FILENAME) = 'LEASE BOX 7'"));
         }
     }

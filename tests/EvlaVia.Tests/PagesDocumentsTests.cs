@@ -11,26 +11,11 @@ namespace EvlaVia.Tests
     /// saved through the ribbon's save (callbackMain1 SAVE_RTF), then downloaded and opened again with the new text (the editor
     /// reads it from the check-out list: READFROMFILESTREAM INIT 9 and GET_FILESIZE '3').</summary>
     [Collection("site")]
-    public class PagesDocumentsTests
+    public class PagesDocumentsTests : SitePage
     {
-        readonly SiteFixture site;
-        readonly HttpClient http;
-        public PagesDocumentsTests(SiteFixture site)
+        public PagesDocumentsTests(SiteFixture site) : base(site)
         {
-            this.site = site;
-            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer() }) { Timeout = System.TimeSpan.FromMinutes(5) };
-            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
-            Post("Default.aspx", http.GetStringAsync(site.Url + "Default.aspx").Result, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
-        }
-
-        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + Regex.Escape(name) + "\"[^>]*value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
-
-        string Post(string page, string html, Dictionary<string, string> values)
-        {
-            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
-            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
-            if (!values.ContainsKey("__EVENTARGUMENT")) values["__EVENTARGUMENT"] = "";
-            return http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result;
+            Login();
         }
 
         [Fact]
@@ -67,16 +52,6 @@ namespace EvlaVia.Tests
             Assert.DoesNotContain("offer.txt", pdf);
             Assert.Contains(">Contracts</a>", pdf);   // the path's tree keeps its nodes across the post-back
             Assert.DoesNotMatch("alert\\(", pdf);
-        }
-
-        object Sql(string sql)
-        {
-            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
-            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
-            {
-                c.Open();
-                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
-            }
         }
 
         /// <summary>VersionNote: a version's note shown and stored (Mode U); the version made current with a note (Mode MC):

@@ -9,38 +9,9 @@ namespace EvlaVia.Tests
     /// <summary>A user who is no administrator in the explorer, then the document pages of issue 23 (preview, notes,
     /// quick e-mail) over HTTP.</summary>
     [Collection("site")]
-    public class PagesDocumentsViewTests
+    public class PagesDocumentsViewTests : SitePage
     {
-        readonly SiteFixture site;
-        public PagesDocumentsViewTests(SiteFixture site) { this.site = site; }
-
-        object Sql(string sql)
-        {
-            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
-            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
-            {
-                c.Open();
-                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
-            }
-        }
-
-        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
-
-        string Post(HttpClient http, string page, string html, Dictionary<string, string> values)
-        {
-            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
-            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
-            if (!values.ContainsKey("__EVENTARGUMENT")) values["__EVENTARGUMENT"] = "";
-            return WebUtility.HtmlDecode(http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result);
-        }
-
-        HttpClient Login(string user)
-        {
-            var http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer() }) { Timeout = System.TimeSpan.FromMinutes(5) };
-            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
-            Post(http, "Default.aspx", http.GetStringAsync(site.Url + "Default.aspx").Result, new Dictionary<string, string> { { "txtUserName", user }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
-            return http;
-        }
+        public PagesDocumentsViewTests(SiteFixture site) : base(site, decode: true) { }
 
         /// <summary>A web user in a group (no settings of his own, as a new user has), the group's rights on the
         /// cabinet "Ledger" (a file in it) and none on "Payroll".</summary>
@@ -67,7 +38,7 @@ namespace EvlaVia.Tests
         public void AUserWhoIsNoAdministratorReachesTheExplorerAndSeesOnlyWhatHisGroupMayList()
         {
             AddClerk();
-            HttpClient http = Login("BOOKKEEPER");
+            HttpClient http = Session("BOOKKEEPER");
             string main = WebUtility.HtmlDecode(http.GetStringAsync(site.Url + "Main.aspx").Result);
             Assert.Contains("data-key=\"0\"", main);
             Assert.DoesNotContain("Object reference not set", main);
@@ -82,7 +53,7 @@ namespace EvlaVia.Tests
         public void ThePreviewPanelShowsAPdfOfTheExplorerAndPdfblobSendsItsContent()
         {
             AddClerk();
-            HttpClient http = Login("BOOKKEEPER");
+            HttpClient http = Session("BOOKKEEPER");
             string main = WebUtility.HtmlDecode(http.GetStringAsync(site.Url + "Main.aspx").Result);
             string ledger = Post(http, "Main.aspx", main, new Dictionary<string, string> { { "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##" }, { "TreeMain", "FD00000971|0" } });
             // a click on the PDF's row: the viewer panel's callback with "<id>||<name>||<checked out by another>"
@@ -109,7 +80,7 @@ namespace EvlaVia.Tests
         {
             AddClerk();
             Sql("UPDATE CONTAINER SET NOTES = 'Opened in May' WHERE FILEID = 'FL00000971'");
-            HttpClient http = Login("BOOKKEEPER");
+            HttpClient http = Session("BOOKKEEPER");
             string page = WebUtility.HtmlDecode(http.GetStringAsync(site.Url + "DocumentNotes.aspx?FFID=FL00000971").Result);
             Assert.Contains("Opened in May", page);
             // the group may add versions (right 5) but not overwrite (right 7): the notes he posts back changed are not kept
@@ -126,7 +97,7 @@ namespace EvlaVia.Tests
         {
             AddClerk();
             Sql("UPDATE USERMASTER SET EMAIL = 'bookkeeper@example.test', EMAILID = 'bookkeeper@example.test' WHERE USERID = 'UR0007'");
-            HttpClient http = Login("BOOKKEEPER");
+            HttpClient http = Session("BOOKKEEPER");
             const string page = "QuickEmail.aspx?FFID=FL00000971&FILENAME=journal.txt&Path=";
             string form = WebUtility.HtmlDecode(http.GetStringAsync(site.Url + page).Result);
             Assert.Contains("journal.txt", form);

@@ -10,47 +10,15 @@ namespace EvlaVia.Tests
     /// <summary>The web e-forms (eForms/eFormHome, Reports, Themes) over the WEBEFORM_* procedures: a form made and
     /// listed, a report of it, a theme; the names and rights the pages check.</summary>
     [Collection("site")]
-    public class PagesEFormsTests
+    public class PagesEFormsTests : SitePage
     {
-        readonly SiteFixture site;
-        readonly HttpClient http;
-        public PagesEFormsTests(SiteFixture site)
+        public PagesEFormsTests(SiteFixture site) : base(site, redirect: false, hidden: true, decode: true)
         {
-            this.site = site;
             // DESIGNER may make forms (the CREATEFORM right, 11th) but owns none of ADMIN's
             if (Sql("SELECT COUNT(*) FROM USERMASTER WHERE USERID = 'UR0024'").ToString() == "0")
                 Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS, APPRIGHT) SELECT 'UR0024', 'DESIGNER', PASSWARD, 'N', 1, 0, 0, 0, 1, 'NNNNNNNNNNYN' FROM USERMASTER WHERE USERID = 'UR0001'");
-            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer(), AllowAutoRedirect = false }) { Timeout = System.TimeSpan.FromMinutes(5) };
-            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
         }
 
-        object Sql(string sql)
-        {
-            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
-            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
-            {
-                c.Open();
-                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
-            }
-        }
-
-        string Get(string page) { return http.GetStringAsync(site.Url + page).Result; }
-        /// <summary>Posts the page's form back as a browser does (its hidden fields, then the pairs given).</summary>
-        HttpResponseMessage Send(string page, string html, params string[] pairs)
-        {
-            var values = new Dictionary<string, string> { { "__EVENTTARGET", "" }, { "__EVENTARGUMENT", "" } };
-            foreach (Match m in Regex.Matches(html, "<input[^>]*type=\"hidden\"[^>]*>"))
-            {
-                Match name = Regex.Match(m.Value, "name=\"([^\"]*)\""), value = Regex.Match(m.Value, "value=\"([^\"]*)\"");
-                if (name.Success) values[WebUtility.HtmlDecode(name.Groups[1].Value)] = WebUtility.HtmlDecode(value.Groups[1].Value);
-            }
-            for (int i = 0; i < pairs.Length; i += 2) values[pairs[i]] = pairs[i + 1];
-            var body = new StringContent(string.Join("&", values.Select(v => WebUtility.UrlEncode(v.Key) + "=" + WebUtility.UrlEncode(v.Value))),
-                System.Text.Encoding.UTF8, "application/x-www-form-urlencoded");
-            return http.PostAsync(site.Url + page, body).Result;
-        }
-        string Post(string page, string html, params string[] pairs) { return WebUtility.HtmlDecode(Send(page, html, pairs).Content.ReadAsStringAsync().Result); }
-        void Login(string user) { Send("Default.aspx", Get("Default.aspx"), "txtUserName", user, "txtPassword", "x", "btnLogin", "Login"); }
         const string Cat = "ctl00$ContentPlaceHolder1$idCat_DropDown";
 
         [Fact]

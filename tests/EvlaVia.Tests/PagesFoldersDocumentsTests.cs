@@ -1,5 +1,4 @@
 using System.Collections.Generic;
-using System.Data.SqlClient;
 using System.Net;
 using System.Net.Http;
 using System.Text;
@@ -12,26 +11,11 @@ namespace EvlaVia.Tests
     /// and paste (Main's post-backs as its script sends them), a document's new owner (ChangeOwner.aspx) and a search
     /// saved (SaveSearch.aspx) into Main's saved-search tree.</summary>
     [Collection("site")]
-    public class PagesFoldersDocumentsTests
+    public class PagesFoldersDocumentsTests : SitePage
     {
-        readonly SiteFixture site;
-        readonly HttpClient http;
-        public PagesFoldersDocumentsTests(SiteFixture site)
+        public PagesFoldersDocumentsTests(SiteFixture site) : base(site)
         {
-            this.site = site;
-            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer() }) { Timeout = System.TimeSpan.FromMinutes(5) };
-            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
-            string page = http.GetStringAsync(site.Url + "Default.aspx").Result;
-            Post("Default.aspx", page, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
-        }
-
-        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
-
-        string Post(string page, string html, Dictionary<string, string> values)
-        {
-            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
-            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
-            return http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result;
+            Login();
         }
 
         /// <summary>Main's post-back to TARGET ('' for the page) with ARGUMENT, as its script sends it.</summary>
@@ -48,22 +32,12 @@ namespace EvlaVia.Tests
             return http.PostAsync(site.Url + "UploadFile.aspx?FolderID=" + folder, form).Result.Content.ReadAsStringAsync().Result.Trim();
         }
 
-        object Scalar(string sql)
-        {
-            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
-            using (var c = new SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
-            {
-                c.Open();
-                return new SqlCommand(sql, c).ExecuteScalar();
-            }
-        }
-
         /// <summary>A cabinet NAME (id FD0000070N) holding the folder "Inner" (FD0000070N+1).</summary>
         void Cabinet(int n, string name)
         {
             string id = "FD" + n.ToString("00000000"), inner = "FD" + (n + 1).ToString("00000000");
-            Scalar("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('" + id + "', '" + name + "', '0', GETDATE(), GETDATE(), 'UR0001', 1, 1, 'N')");
-            Scalar("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('" + inner + "', 'Inner', '" + id + "', GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N')");
+            Sql("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('" + id + "', '" + name + "', '0', GETDATE(), GETDATE(), 'UR0001', 1, 1, 'N')");
+            Sql("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('" + inner + "', 'Inner', '" + id + "', GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N')");
         }
 
         [Fact]
@@ -75,16 +49,16 @@ namespace EvlaVia.Tests
             Assert.Matches("^FL\\d{8}$", doc);
 
             Main("", "DeleteFileFolderList##" + doc + "##true");
-            Assert.Equal("Y|Y|UR0001", Scalar("SELECT FILEDELETEFLAG + '|' + SELFDELETEFLAG + '|' + DELETEBY FROM CONTAINER WHERE FILEID = '" + doc + "'"));
-            Assert.Equal("N", Scalar("SELECT FILEDELETEFLAG FROM CONTAINER WHERE FILEID = '" + kept + "'"));
+            Assert.Equal("Y|Y|UR0001", Sql("SELECT FILEDELETEFLAG + '|' + SELFDELETEFLAG + '|' + DELETEBY FROM CONTAINER WHERE FILEID = '" + doc + "'"));
+            Assert.Equal("N", Sql("SELECT FILEDELETEFLAG FROM CONTAINER WHERE FILEID = '" + kept + "'"));
             // once in the bin it is gone from the folder: deleting it again is refused with the page's message
             Assert.Contains("The file or folder no longer exists.", Main("", "DeleteFileFolderList##" + doc + "##true"));
 
             // the cabinet: itself listed in the bin, what it holds deleted with it
             Main("", "DeleteFileFolderList##FD00000701##false");
-            Assert.Equal("Y|Y", Scalar("SELECT FOLDERDELETEFLAG + '|' + SELFDELETEFLAG FROM FOLDERSTRUCTURE WHERE FOLDERID = 'FD00000701'"));
-            Assert.Equal("Y|N", Scalar("SELECT FOLDERDELETEFLAG + '|' + SELFDELETEFLAG FROM FOLDERSTRUCTURE WHERE FOLDERID = 'FD00000702'"));
-            Assert.Equal("Y|N", Scalar("SELECT FILEDELETEFLAG + '|' + SELFDELETEFLAG FROM CONTAINER WHERE FILEID = '" + kept + "'"));
+            Assert.Equal("Y|Y", Sql("SELECT FOLDERDELETEFLAG + '|' + SELFDELETEFLAG FROM FOLDERSTRUCTURE WHERE FOLDERID = 'FD00000701'"));
+            Assert.Equal("Y|N", Sql("SELECT FOLDERDELETEFLAG + '|' + SELFDELETEFLAG FROM FOLDERSTRUCTURE WHERE FOLDERID = 'FD00000702'"));
+            Assert.Equal("Y|N", Sql("SELECT FILEDELETEFLAG + '|' + SELFDELETEFLAG FROM CONTAINER WHERE FILEID = '" + kept + "'"));
             string main = http.GetStringAsync(site.Url + "Main.aspx").Result;
             string root = Post("Main.aspx", main, new Dictionary<string, string> { { "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##" }, { "TreeMain", "0" } });
             Assert.DoesNotMatch(">Drafts</a>", root);
@@ -101,11 +75,11 @@ namespace EvlaVia.Tests
             var row = Regex.Match(Regex.Match(bin, "<tr[^>]*data-key=\"" + doc + "\"[^>]*>").Value, "__doPostBack\\((?:'|&#39;)([^'&]+)(?:'|&#39;),(?:'|&#39;)(SELECT\\|\\d+)");
             Assert.True(row.Success);
             string selected = Post("RecycleBin.aspx", bin, new Dictionary<string, string> { { "__EVENTTARGET", row.Groups[1].Value }, { "__EVENTARGUMENT", row.Groups[2].Value } });
-            Assert.Equal("Y", Scalar("SELECT FILEDELETEFLAG FROM CONTAINER WHERE FILEID = '" + doc + "'"));
+            Assert.Equal("Y", Sql("SELECT FILEDELETEFLAG FROM CONTAINER WHERE FILEID = '" + doc + "'"));
             // the browser posts the grid's focused row with it (the client grid's field)
             string restored = Post("RecycleBin.aspx", selected, new Dictionary<string, string> { { "__EVENTTARGET", "callbackProfile" }, { "__EVENTARGUMENT", "Restore" },
                 { row.Groups[1].Value + "$FocusedRow", row.Groups[2].Value.Substring(7) } });
-            Assert.Equal("N", Scalar("SELECT FILEDELETEFLAG FROM CONTAINER WHERE FILEID = '" + doc + "'"));
+            Assert.Equal("N", Sql("SELECT FILEDELETEFLAG FROM CONTAINER WHERE FILEID = '" + doc + "'"));
             Assert.DoesNotContain("data-key=\"" + doc + "\"", restored);
         }
 
@@ -116,17 +90,17 @@ namespace EvlaVia.Tests
             string doc = Upload("FD00000711", "letter.txt", "dear");
             // copy into its own folder: both kept, the copy under the next free name, its content the same
             Main("TreeMain", "CutCopyFileFolderList##COPY##" + doc + "##FD00000711##x##FD00000711");
-            Assert.Equal("dear", Encoding.UTF8.GetString((byte[])Scalar("SELECT DOCUMENT FROM CONTAINER WHERE FOLDERID = 'FD00000711' AND FILENAME = 'letter (1).txt'")));
+            Assert.Equal("dear", Encoding.UTF8.GetString((byte[])Sql("SELECT DOCUMENT FROM CONTAINER WHERE FOLDERID = 'FD00000711' AND FILENAME = 'letter (1).txt'")));
             // copy into another folder: the same name there
             Main("TreeMain", "CutCopyFileFolderList##COPY##" + doc + "##FD00000712##x##FD00000711");
-            Assert.Equal(1, (int)Scalar("SELECT COUNT(*) FROM CONTAINER WHERE FOLDERID = 'FD00000712' AND FILENAME = 'letter.txt' AND FILEDELETEFLAG = 'N'"));
+            Assert.Equal(1, (int)Sql("SELECT COUNT(*) FROM CONTAINER WHERE FOLDERID = 'FD00000712' AND FILENAME = 'letter.txt' AND FILEDELETEFLAG = 'N'"));
             // cut into a folder holding the name: it stays where it is (the page asks what to do)
             Main("TreeMain", "CutCopyFileFolderList##CUT##" + doc + "##FD00000712##x##FD00000711");
-            Assert.Equal("FD00000711", Scalar("SELECT FOLDERID FROM CONTAINER WHERE FILEID = '" + doc + "'"));
+            Assert.Equal("FD00000711", Sql("SELECT FOLDERID FROM CONTAINER WHERE FILEID = '" + doc + "'"));
             // the copy cut into the inner folder moves there
-            string copy = (string)Scalar("SELECT FILEID FROM CONTAINER WHERE FOLDERID = 'FD00000711' AND FILENAME = 'letter (1).txt'");
+            string copy = (string)Sql("SELECT FILEID FROM CONTAINER WHERE FOLDERID = 'FD00000711' AND FILENAME = 'letter (1).txt'");
             Main("TreeMain", "CutCopyFileFolderList##CUT##" + copy + "##FD00000712##x##FD00000711");
-            Assert.Equal("FD00000712", Scalar("SELECT FOLDERID FROM CONTAINER WHERE FILEID = '" + copy + "'"));
+            Assert.Equal("FD00000712", Sql("SELECT FOLDERID FROM CONTAINER WHERE FILEID = '" + copy + "'"));
         }
 
         [Fact]
@@ -139,7 +113,7 @@ namespace EvlaVia.Tests
             Assert.Contains("CLERK", form);
             string saved = Post(url, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SaveData##CLERK##UR0002" } });
             Assert.Contains("closeChangeOwner('','CLERK','UR0002')", saved);
-            Assert.Equal("UR0002", Scalar("SELECT OWNERID FROM CONTAINER WHERE FILEID = '" + doc + "'"));
+            Assert.Equal("UR0002", Sql("SELECT OWNERID FROM CONTAINER WHERE FILEID = '" + doc + "'"));
         }
 
         [Fact]
@@ -149,9 +123,9 @@ namespace EvlaVia.Tests
             Post("Search.aspx", search, new Dictionary<string, string> { { "txtFreeSearch", "offer" }, { "chkNameDesc", "chkNameDesc" }, { "btnFreeSearch", "Search" } });
             string form = http.GetStringAsync(site.Url + "SaveSearch.aspx").Result;
             Assert.Contains("UpdatemainSearch('SearchTreeSS')", Post("SaveSearch.aspx", form, new Dictionary<string, string> { { "txtSSName", "Offers" }, { "rdgSavesearch", "0" }, { "btnOk", "OK" } }));
-            string ssno = (string)Scalar("SELECT SSNO FROM SAVESEARCH WHERE SSNAME = 'Offers' AND SOWNER = 'UR0001'");
+            string ssno = (string)Sql("SELECT SSNO FROM SAVESEARCH WHERE SSNAME = 'Offers' AND SOWNER = 'UR0001'");
             Assert.Matches("^SS\\d{4}$", ssno);
-            Assert.Equal("offer", Scalar("SELECT SEARCHTEXT FROM SAVESEARCH WHERE SSNO = '" + ssno + "'"));
+            Assert.Equal("offer", Sql("SELECT SEARCHTEXT FROM SAVESEARCH WHERE SSNO = '" + ssno + "'"));
             Assert.Contains("data-key=\"" + ssno + "#", Main("", "SearchTreeSS"));
         }
     }

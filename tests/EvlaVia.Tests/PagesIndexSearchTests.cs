@@ -9,36 +9,11 @@ namespace EvlaVia.Tests
     /// <summary>The advanced search by an index value over HTTP (issue 23): a condition set in the profile grid's edit
     /// form (AdvancedSearch.aspx), the search listed in the explorer's grid (Main.aspx).</summary>
     [Collection("site")]
-    public class PagesIndexSearchTests
+    public class PagesIndexSearchTests : SitePage
     {
-        readonly SiteFixture site;
-        readonly HttpClient http;
-        public PagesIndexSearchTests(SiteFixture site)
+        public PagesIndexSearchTests(SiteFixture site) : base(site)
         {
-            this.site = site;
-            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer() }) { Timeout = System.TimeSpan.FromMinutes(5) };
-            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
-            Post("Default.aspx", http.GetStringAsync(site.Url + "Default.aspx").Result, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
-        }
-
-        void Sql(string sql)
-        {
-            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
-            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
-            {
-                c.Open();
-                new System.Data.SqlClient.SqlCommand(sql, c).ExecuteNonQuery();
-            }
-        }
-
-        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
-
-        string Post(string page, string html, Dictionary<string, string> values)
-        {
-            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
-            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
-            if (!values.ContainsKey("__EVENTARGUMENT")) values["__EVENTARGUMENT"] = "";
-            return http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result;
+            Login();
         }
 
         [Fact]

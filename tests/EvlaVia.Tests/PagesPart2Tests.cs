@@ -10,25 +10,11 @@ namespace EvlaVia.Tests
     /// <summary>The import and folder pages over HTTP (issue 23): files uploaded into a folder the way the explorer's
     /// drag-and-drop does (UploadFile.aspx, FileUpload.ashx), then renamed (Rename.aspx) with its duplicate-name rule; a cabinet created (NewCabinet.aspx) and renamed.</summary>
     [Collection("site")]
-    public class PagesPart2Tests
+    public class PagesPart2Tests : SitePage
     {
-        readonly SiteFixture site;
-        readonly HttpClient http;
-        public PagesPart2Tests(SiteFixture site)
+        public PagesPart2Tests(SiteFixture site) : base(site)
         {
-            this.site = site;
-            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer() }) { Timeout = System.TimeSpan.FromMinutes(5) };
-            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
-            string page = http.GetStringAsync(site.Url + "Default.aspx").Result;
-            Post("Default.aspx", page, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
-        }
-
-        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
-
-        string Post(string page, string html, Dictionary<string, string> values)
-        {
-            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
-            return http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result;
+            Login();
         }
 
         string Upload(string page, string name, string text)

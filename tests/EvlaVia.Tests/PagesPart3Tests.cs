@@ -8,47 +8,14 @@ namespace EvlaVia.Tests
 {
     /// <summary>The site's administration, shared-link, workflow, signature-request and e-form pages over HTTP.</summary>
     [Collection("site")]
-    public class PagesPart3Tests
+    public class PagesPart3Tests : SitePage
     {
-        readonly SiteFixture site;
-        readonly HttpClient http;
-        public PagesPart3Tests(SiteFixture site)
-        {
-            this.site = site;
-            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer(), AllowAutoRedirect = false }) { Timeout = System.TimeSpan.FromMinutes(5) };
-            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
-        }
-
-        /// <summary>Runs SQL on the fixture's database (its SQL Server stand-in's port is the fixture's own).</summary>
-        void Sql(string sql)
-        {
-            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
-            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
-            {
-                c.Open();
-                new System.Data.SqlClient.SqlCommand(sql, c).ExecuteNonQuery();
-            }
-        }
-
-        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
-
-        string Post(string page, string html, Dictionary<string, string> values)
-        {
-            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
-            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
-            return WebUtility.HtmlDecode(http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result);
-        }
-
-        void LoginAdmin()
-        {
-            string page = http.GetStringAsync(site.Url + "Default.aspx").Result;
-            Post("Default.aspx", page, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
-        }
+        public PagesPart3Tests(SiteFixture site) : base(site, redirect: false, decode: true) { }
 
         [Fact]
         public void AdminAddsAGroupAndASecondOfTheSameNameIsRefused()
         {
-            LoginAdmin();
+            Login();
             const string page = "NewGroup.aspx?ACTIONTYPE=1&GROUPID=0";
             string form = http.GetStringAsync(site.Url + page).Result;
             var values = new Dictionary<string, string> { { "__EVENTARGUMENT", "SAVE" }, { "txtName", "Auditors" }, { "txtDesc", "Reads the books" }, { "mnuDefaultSecurity$ITC0$chkGroup0", "mnuDefaultSecurity$ITC0$chkGroup0" } };
@@ -66,7 +33,7 @@ namespace EvlaVia.Tests
         [Fact]
         public void AUserSharesAFileAndTheLinkOpensWithoutLoggingIn()
         {
-            LoginAdmin();
+            Login();
             http.GetStringAsync(site.Url + "Main.aspx").Wait();   // the explorer opens the shared-link library's connection
             const string page = "CreateSharedLink.aspx?MODE=N&FFID=FL00000001";
             string form = http.GetStringAsync(site.Url + page).Result;
@@ -87,7 +54,7 @@ namespace EvlaVia.Tests
         public void AddingAUserStopsAtTheLicenceCount()
         {
             // the licence's user counts come from the file server, whose stand-in refuses: no user may be added
-            LoginAdmin();
+            Login();
             http.GetStringAsync(site.Url + "Main.aspx").Wait();
             const string page = "NewUser.aspx?ACTIONTYPE=1&UserType=NormalUser";
             string form = http.GetStringAsync(site.Url + page).Result;
@@ -97,7 +64,7 @@ namespace EvlaVia.Tests
         [Fact]
         public void ChangePasswordRefusesAMismatchAndAWeakPassword()
         {
-            LoginAdmin();
+            Login();
             string form = http.GetStringAsync(site.Url + "Change_Password.aspx").Result;
             Assert.Contains("The new password and its confirmation do not match.", Post("Change_Password.aspx", form, new Dictionary<string, string> { { "txtNewPwd", "Secret#12345" }, { "txtConfirmPwd", "Other#12345" }, { "btnOk", "OK" } }));
             Assert.Contains("The password is not strong enough.", Post("Change_Password.aspx", form, new Dictionary<string, string> { { "txtNewPwd", "abc" }, { "txtConfirmPwd", "abc" }, { "btnOk", "OK" } }));
@@ -106,7 +73,7 @@ namespace EvlaVia.Tests
         [Fact]
         public void LogoutEndsTheSession()
         {
-            LoginAdmin();
+            Login();
             Assert.DoesNotContain("window.top.location.href", http.GetStringAsync(site.Url + "NewGroup.aspx?ACTIONTYPE=1&GROUPID=0").Result);
             Assert.Equal(HttpStatusCode.Found, http.GetAsync(site.Url + "logout.aspx").Result.StatusCode);
             // the administration pages send the browser back to the login page
@@ -116,7 +83,7 @@ namespace EvlaVia.Tests
         public void TheWorkflowListShowsTheWorkflows()
         {
             Sql("INSERT INTO WFMASTER (WFID, WFNAME, WFDESC, CREATEDBY) VALUES ('WF00000901', 'Approval', 'Two-step approval', 'UR0001')");
-            LoginAdmin();
+            Login();
             string list = http.GetStringAsync(site.Url + "WFList.aspx").Result;
             Assert.Matches("<td[^>]*>Approval</td>", list);
             Assert.Matches("<td[^>]*>ADMIN</td>", list);   // its creator's name

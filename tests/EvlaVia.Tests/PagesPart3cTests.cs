@@ -9,50 +9,9 @@ namespace EvlaVia.Tests
     /// <summary>Public shares (SharedLinkConfig, ShareLink) and signature requests (CreateSignRequest, the outside
     /// signer's SignRequest/WebForm1) over HTTP.</summary>
     [Collection("site")]
-    public class PagesPart3cTests
+    public class PagesPart3cTests : SitePage
     {
-        readonly SiteFixture site;
-        readonly HttpClient http;
-        public PagesPart3cTests(SiteFixture site)
-        {
-            this.site = site;
-            http = Client(new CookieContainer());
-        }
-
-        static HttpClient Client(CookieContainer cookies)
-        {
-            var c = new HttpClient(new HttpClientHandler { CookieContainer = cookies, AllowAutoRedirect = false }) { Timeout = System.TimeSpan.FromMinutes(5) };
-            c.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
-            return c;
-        }
-
-        void Sql(string sql)
-        {
-            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
-            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
-            {
-                c.Open();
-                new System.Data.SqlClient.SqlCommand(sql, c).ExecuteNonQuery();
-            }
-        }
-
-        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
-
-        string Post(HttpClient client, string page, string html, Dictionary<string, string> values)
-        {
-            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
-            foreach (Match m in Regex.Matches(html, "<input type=\"hidden\" id=\"(hdn[A-Za-z]+)\" name=\"hdn[A-Za-z]+\" value=\"([^\"]*)\""))
-                if (!values.ContainsKey(m.Groups[1].Value)) values[m.Groups[1].Value] = WebUtility.HtmlDecode(m.Groups[2].Value);   // the page's hidden fields, as a browser posts them
-            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
-            return client.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result;
-        }
-
-        void LoginAdmin()
-        {
-            string page = http.GetStringAsync(site.Url + "Default.aspx").Result;
-            Post(http, "Default.aspx", page, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
-            http.GetStringAsync(site.Url + "Main.aspx").Wait();   // the explorer: the grid the share page updates, the libraries' connection
-        }
+        public PagesPart3cTests(SiteFixture site) : base(site, redirect: false, hidden: true) { }
 
         /// <summary>ADMIN makes a public link of the file (SharedLinkConfig, "SHARE"); its token, from the link shown.</summary>
         string Share(string fileId, Dictionary<string, string> options)
@@ -69,7 +28,7 @@ namespace EvlaVia.Tests
         [Fact]
         public void AUserSharesAFilePubliclyAndAStrangerOpensItWithoutLoggingIn()
         {
-            LoginAdmin();
+            LoginToExplorer();
             string token = Share("FL00000001", new Dictionary<string, string>());
             var stranger = Client(new CookieContainer());
             string shared = WebUtility.HtmlDecode(stranger.GetStringAsync(site.Url + "ShareLink.aspx?TokenID=" + token).Result);
@@ -81,7 +40,7 @@ namespace EvlaVia.Tests
         public void APublicLinkWithAPasswordOrPastItsExpiryListsNothing()
         {
             Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000904', 'terms.txt', 'Terms', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x6869, 'N')");
-            LoginAdmin();
+            LoginToExplorer();
             string token = Share("FL00000904", new Dictionary<string, string> { { "chkPassword", "chkPassword" }, { "txtPwd", "Secret#1" }, { "txtConfPwd", "Secret#1" } });
             var stranger = Client(new CookieContainer());
             string shared = stranger.GetStringAsync(site.Url + "ShareLink.aspx?TokenID=" + token).Result;
@@ -99,7 +58,7 @@ namespace EvlaVia.Tests
         {
             Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000903', 'lease.pdf', 'Lease', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x25504446, 'N')");
             Sql("UPDATE USERMASTER SET FULLNAME = 'Ada Admin' WHERE USERID = 'UR0001'");   // the page reads the sender's full name
-            LoginAdmin();
+            LoginToExplorer();
             const string page = "CreateSignRequest.aspx?LOC=FL00000903&MODE=N";
             string form = http.GetStringAsync(site.Url + page).Result;
             Assert.Contains("lease.pdf", form);
@@ -173,7 +132,7 @@ namespace EvlaVia.Tests
         public void AUserAsksForFilesAndAStrangerOpensTheUploadPageWithoutLoggingIn()
         {
             Sql("UPDATE USERMASTER SET FULLNAME = 'Ada Admin' WHERE USERID = 'UR0001'");
-            LoginAdmin();
+            LoginToExplorer();
             const string page = "createreqlink.aspx?MODE=N&LOC=FD00000001";
             string form = http.GetStringAsync(site.Url + page).Result;
             string token = Regex.Match(form, "id=\"hdnTokenID\" name=\"hdnTokenID\" value=\"([0-9A-F]{32})\"").Groups[1].Value;

@@ -9,48 +9,14 @@ namespace EvlaVia.Tests
 {
     /// <summary>The explorer's workflow list chosen in the tree; a user's signature saved; a signing in the signature log.</summary>
     [Collection("site")]
-    public class PagesPart3dTests
+    public class PagesPart3dTests : SitePage
     {
-        readonly SiteFixture site;
-        readonly HttpClient http;
-        public PagesPart3dTests(SiteFixture site)
-        {
-            this.site = site;
-            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer(), AllowAutoRedirect = false }) { Timeout = System.TimeSpan.FromMinutes(5) };
-            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
-        }
-
-        object Sql(string sql)
-        {
-            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
-            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
-            {
-                c.Open();
-                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
-            }
-        }
-
-        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
-        string Get(string page) { return http.GetStringAsync(site.Url + page).Result; }
-        string Post(string page, string html, Dictionary<string, string> values)
-        {
-            foreach (Match m in Regex.Matches(html, "<input type=\"hidden\" id=\"[^\"]*\" name=\"([^\"]*)\" value=\"([^\"]*)\""))
-                if (!values.ContainsKey(m.Groups[1].Value)) values[m.Groups[1].Value] = WebUtility.HtmlDecode(m.Groups[2].Value);
-            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
-            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
-            return WebUtility.HtmlDecode(http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result);
-        }
-        string Login()
-        {
-            string page0 = Get("Default.aspx");
-            Post("Default.aspx", page0, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
-            return Get("Main.aspx");
-        }
+        public PagesPart3dTests(SiteFixture site) : base(site, redirect: false, hidden: true, decode: true) { }
 
         [Fact]
         public void AWorkflowListChosenInTheTreeFillsTheWorkflowGrid()
         {
-            string main = Login();
+            string main = LoginToExplorer();
             Sql("UPDATE USERMASTER SET FULLNAME = 'Site Administrator' WHERE USERID = 'UR0001'");
             Sql("INSERT INTO WFMASTER (WFID, WFNAME, WFDESC, CREATEDBY, MANAGERS, WATCHERS) VALUES ('WF00000961', 'Check WF00000961', '', 'UR0001', 'UR0001', '')");
             Sql("INSERT INTO WFSTEPS (STEPID, WFID, ORDERNO, STEPNAME, STEPINSTRUCTIONS, PARTICIPANTS, DUEBY, REFDOCIDS) VALUES ('ST00000961', 'WF00000961', 1, 'Sign the offer', 'Check the offer', 'UR0001', 2, '')");
@@ -73,7 +39,7 @@ namespace EvlaVia.Tests
         [Fact]
         public void AUsersSignatureIsSavedAndASigningIsShownInTheLog()
         {
-            Login();
+            LoginToExplorer();
             string body = "{\"strparam\":\"Ann Signer\u2660Acme\u2660Manager\u2660ann@example.org\u26600\u2660Arial\u266012\u2660\u2660AS\u2660\u2660UR0001\",\"images\":\"data:image/png;base64,AQID\u2660data:image/png;base64,BAUG\u2660AQID\u2660BAUG\"}";
             string answer = http.PostAsync(site.Url + "Main.aspx/SaveSignaturetoDB", new StringContent(body, Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Result;
             Assert.Matches("SG\\d{8}\u2660SG\\d{8}", Regex.Unescape(answer));
@@ -97,7 +63,7 @@ namespace EvlaVia.Tests
         [Fact]
         public void ASignatureSavedAgainWithItsIdsReplacesTheUsersSignature()
         {
-            Login();
+            LoginToExplorer();
             string[] ids = SaveSignature("UR0002", "Carl Clerk", "", "").Split('\u2660');
             Assert.Equal(2, ids.Length);
             Assert.Equal(ids[0] + "\u2660" + ids[1], SaveSignature("UR0002", "Carl C. Clerk", ids[0], ids[1]));
@@ -110,7 +76,7 @@ namespace EvlaVia.Tests
         [Fact]
         public void TheSignatureLogKeepsToItsDatesAndRefusesAFromDateAfterTheToDate()
         {
-            Login();
+            LoginToExplorer();
             Sql("EXEC ADDSIGNATURELOG @USERID = 'UR0001', @FILEID = 'FL00000001', @CERTIFY = -1, @REASON = 'long ago', @CRID = 'CR0001'");
             Sql("UPDATE SIGNATURE_LOG SET SIGN_TIME = '2001-01-02 10:00' WHERE REASON = 'long ago'");
             Sql("EXEC ADDSIGNATURELOG @USERID = 'UR0001', @FILEID = 'FL00000001', @CERTIFY = -1, @REASON = 'today', @CRID = 'CR0001'");

@@ -12,45 +12,14 @@ namespace EvlaVia.Tests
     /// (EmailSenderJobList: GETEMAILLOG, GETEMAILREMINDERJOBSBYUSERID, DELETE_EMAILCONFIGURATION) and an external
     /// user's folders and their contents (External.aspx, FILLFOLDERFILES_EXTERNAL).</summary>
     [Collection("site")]
-    public class PagesProceduresTests
+    public class PagesProceduresTests : SitePage
     {
-        readonly SiteFixture site;
-
-        public PagesProceduresTests(SiteFixture site) { this.site = site; }
-
-        object Sql(string sql)
-        {
-            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
-            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
-            {
-                c.Open();
-                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
-            }
-        }
-
-        HttpClient Login(string user)
-        {
-            var http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer() }) { Timeout = System.TimeSpan.FromMinutes(5) };
-            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
-            Post(http, "Default.aspx", http.GetStringAsync(site.Url + "Default.aspx").Result, new Dictionary<string, string> { { "txtUserName", user }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
-            return http;
-        }
-
-        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
-
-        string Post(HttpClient http, string page, string html, Dictionary<string, string> values)
-        {
-            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
-            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
-            var body = new StringContent(string.Join("&", System.Linq.Enumerable.Select(values, v => WebUtility.UrlEncode(v.Key) + "=" + WebUtility.UrlEncode(v.Value))),
-                System.Text.Encoding.UTF8, "application/x-www-form-urlencoded");
-            return http.PostAsync(site.Url + page, body).Result.Content.ReadAsStringAsync().Result;
-        }
+        public PagesProceduresTests(SiteFixture site) : base(site) { }
 
         [Fact]
         public void ACabinetIsCreatedWithASection()
         {
-            var http = Login("ADMIN");
+            var http = Session("ADMIN");
             string form = http.GetStringAsync(site.Url + "NewCabinet.aspx").Result;
             form = Post(http, "NewCabinet.aspx", form, new Dictionary<string, string> { { "__EVENTARGUMENT", "Sections" } });
             form = Post(http, "NewCabinet.aspx", form, new Dictionary<string, string> { { "__EVENTARGUMENT", "Update_Section##N##Letters##Incoming letters##3##0##false" } });
@@ -62,7 +31,7 @@ namespace EvlaVia.Tests
         [Fact]
         public void AFlagIsSavedAndListed()
         {
-            var http = Login("ADMIN");
+            var http = Session("ADMIN");
             string form = http.GetStringAsync(site.Url + "Flag.aspx").Result;
             string page = Post(http, "Flag.aspx", form, new Dictionary<string, string> { { "__EVENTARGUMENT", "Save" }, { "txtName", "Urgent" }, { "cmbFlag", "3" }, { "hdnstrRecMode", "Save" } });
             Assert.Matches("<td[^>]*>Urgent</td>", page);
@@ -81,7 +50,7 @@ namespace EvlaVia.Tests
                 "INSERT INTO FOLDERTEMPLATESTRUCTURE (FILEFOLDERID, FTID, FOLDERHEADER, FILEFOLDERNAME, FOLDERDESC, ICONID) VALUES ('FS00000001', 'FT00000001', NULL, 'Project', 'A project', 1)",
                 "INSERT INTO FOLDERTEMPLATESTRUCTURE (FILEFOLDERID, FTID, FOLDERHEADER, FILEFOLDERNAME, FOLDERDESC, ICONID) VALUES ('FS00000002', 'FT00000001', 'FS00000001', 'Drawings', 'Its drawings', 1)" })
                 Sql(sql);
-            var http = Login("ADMIN");
+            var http = Session("ADMIN");
             const string url = "NewFolder.aspx?PID=FD00000981";
             string page = Post(http, url, http.GetStringAsync(site.Url + url).Result, new Dictionary<string, string> { { "__EVENTARGUMENT", "PerformSave##1" },
                 { "txtName", "Bridge" }, { "txtDesc", "Bridge" }, { "txtNotes", "" }, { "rdType", "1" }, { "cmbTemplate", "FT00000001" }, { "cmbProfile", "PF0095" } });
@@ -97,7 +66,7 @@ namespace EvlaVia.Tests
             Sql("INSERT INTO EMAILJOBCONFIGURATION (JOBID, JOBNAME, USERGROUPIDS) VALUES (7, 'Weekly offers', 'UR0001,')");
             Sql("INSERT INTO EMAILJOBATTACHMENTS (JOBID, ATTACHMENTID) VALUES (7, 'FL00000001')");
             Sql("INSERT INTO SENTEMAILLOGTABLE (JOBID, JOBNAME, STATUS, SENTDATE, SUBJECT, EMAILBODY, ATTACHMENTNAME, ERRORMESSAGE) VALUES (7, 'Weekly offers', 1, GETDATE(), 'Offers', 'This week', 'offer.txt', '')");
-            var http = Login("ADMIN");
+            var http = Session("ADMIN");
             string page = http.GetStringAsync(site.Url + "EmailSenderJobList.aspx").Result;
             Assert.Matches("data-field=\"JOBNAME\">Weekly offers</td>", page);
             Assert.Matches("data-field=\"SUBJECT\">Offers</td>", page);
@@ -121,7 +90,7 @@ namespace EvlaVia.Tests
                 "INSERT INTO EXTERNALUSER (USERID, USERNAME, PASSWARD, ACTIVE, DELFLAG) SELECT 'EU0001', 'guest', PASSWARD, 1, '1' FROM USERMASTER WHERE USERID = 'UR0001'",
                 "INSERT INTO EXTERNALUSERFOLDERS (USERID, FOLDERID, URIGHTS) VALUES ('EU0001', 'FD00000991', 'YNN')" })
                 Sql(sql);
-            var http = Login("guest");
+            var http = Session("guest");
             string page = http.GetStringAsync(site.Url + "External.aspx").Result;
             Assert.Matches("data-field=\"NAME\"[^>]*>Shared</td>", page);
             Assert.DoesNotMatch(">Contracts</td>", page);

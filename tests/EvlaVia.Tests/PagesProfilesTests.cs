@@ -12,14 +12,10 @@ namespace EvlaVia.Tests
     /// folder holds going to unprocessedlist.aspx, whose "New version" makes it the document's next version), and the rules the first two check
     /// (a required index left empty, a folder name taken in the same place).</summary>
     [Collection("site")]
-    public class PagesProfilesTests
+    public class PagesProfilesTests : SitePage
     {
-        readonly SiteFixture site;
-        readonly HttpClient http;
-
-        public PagesProfilesTests(SiteFixture site)
+        public PagesProfilesTests(SiteFixture site) : base(site)
         {
-            this.site = site;
             // a cabinet whose default profile "Invoice" has the indexes Number and Customer (required), and a document in it
             if (Sql("SELECT COUNT(*) FROM PROFILE WHERE PROFILEID = 'PF0091'").ToString() == "0")
                 foreach (string sql in new[] {
@@ -31,32 +27,7 @@ namespace EvlaVia.Tests
                     "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG, PROFID) VALUES ('FD00000901', 'Ledgers', NULL, GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N', 'PF0091')",
                     "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000901', 'bill.txt', 'Bill', 'FD00000901', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x62696C6C, 'N')" })
                     Sql(sql);
-            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer() }) { Timeout = System.TimeSpan.FromMinutes(5) };
-            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
-            Post("Default.aspx", Get("Default.aspx"), new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
-        }
-
-        object Sql(string sql)
-        {
-            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
-            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
-            {
-                c.Open();
-                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
-            }
-        }
-
-        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
-        string Get(string page) { return http.GetStringAsync(site.Url + page).Result; }
-        string Post(string page, string html, Dictionary<string, string> values)
-        {
-            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
-            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
-            if (!values.ContainsKey("__EVENTARGUMENT")) values["__EVENTARGUMENT"] = "";
-            // the property form's view state is longer than Mono's FormUrlEncodedContent takes
-            var body = new StringContent(string.Join("&", System.Linq.Enumerable.Select(values, v => WebUtility.UrlEncode(v.Key) + "=" + WebUtility.UrlEncode(v.Value))),
-                System.Text.Encoding.UTF8, "application/x-www-form-urlencoded");
-            return http.PostAsync(site.Url + page, body).Result.Content.ReadAsStringAsync().Result;
+            Login();
         }
 
         /// <summary>The index grid's values as the page posts them: Number and Customer (rows 1 and 2).</summary>

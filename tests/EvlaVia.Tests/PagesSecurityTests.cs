@@ -13,14 +13,10 @@ namespace EvlaVia.Tests
     /// status menu), two documents related (RelationForm.aspx); then the names they refuse twice and the rights they
     /// ask for.</summary>
     [Collection("site")]
-    public class PagesSecurityTests
+    public class PagesSecurityTests : SitePage
     {
-        readonly SiteFixture site;
-        readonly HttpClient http;
-
-        public PagesSecurityTests(SiteFixture site)
+        public PagesSecurityTests(SiteFixture site) : base(site, hidden: true)
         {
-            this.site = site;
             // a cabinet "Audits" with two documents, the group "Inspectors" (its member INSPECTOR) and the flag "Checked";
             // VISITOR has no rights on the cabinet (the users sign in as the administrator does)
             if (Sql("SELECT COUNT(*) FROM FOLDERSTRUCTURE WHERE FOLDERID = 'FD00000931'").ToString() == "0")
@@ -34,36 +30,6 @@ namespace EvlaVia.Tests
                     "INSERT INTO USERGROUP (USERID, GROUPID) VALUES ('UR0093', 'GR0093')",
                     "INSERT INTO FLAGMASTER (FLAGID, FLGNAME, FLAGIMAGEID) VALUES (93, 'Checked', 4)" })
                     Sql(sql);
-            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer() }) { Timeout = System.TimeSpan.FromMinutes(5) };
-            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
-        }
-
-        object Sql(string sql)
-        {
-            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
-            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
-            {
-                c.Open();
-                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
-            }
-        }
-
-        void Login(string user) { Post("Default.aspx", Get("Default.aspx"), "txtUserName", user, "txtPassword", "x", "btnLogin", "Login"); }
-        string Get(string page) { return http.GetStringAsync(site.Url + page).Result; }
-        /// <summary>Posts the page's form back as a browser does: its hidden fields, then the given name/value pairs.</summary>
-        string Post(string page, string html, params string[] pairs)
-        {
-            var values = new Dictionary<string, string> { { "__EVENTTARGET", "" }, { "__EVENTARGUMENT", "" } };
-            foreach (Match m in Regex.Matches(html, "<input[^>]*type=\"hidden\"[^>]*>"))
-            {
-                Match name = Regex.Match(m.Value, "name=\"([^\"]*)\""), value = Regex.Match(m.Value, "value=\"([^\"]*)\"");
-                if (name.Success) values[WebUtility.HtmlDecode(name.Groups[1].Value)] = WebUtility.HtmlDecode(value.Groups[1].Value);
-            }
-            for (int i = 0; i < pairs.Length; i += 2) values[pairs[i]] = pairs[i + 1];
-            // the view states are longer than Mono's FormUrlEncodedContent takes
-            var body = new StringContent(string.Join("&", values.Select(v => WebUtility.UrlEncode(v.Key) + "=" + WebUtility.UrlEncode(v.Value))),
-                System.Text.Encoding.UTF8, "application/x-www-form-urlencoded");
-            return http.PostAsync(site.Url + page, body).Result.Content.ReadAsStringAsync().Result;
         }
 
         string NewIndex(string name)

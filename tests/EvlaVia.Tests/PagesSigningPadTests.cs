@@ -10,26 +10,9 @@ namespace EvlaVia.Tests
     /// <summary>The signing pad's calls (SignRequest/Sign.html, as the outside signer's page loads it) and the
     /// authenticator app's set-up (TwoFAAuthApp's script), over HTTP.</summary>
     [Collection("site")]
-    public class PagesSigningPadTests
+    public class PagesSigningPadTests : SitePage
     {
-        readonly SiteFixture site;
-        readonly HttpClient http;
-        public PagesSigningPadTests(SiteFixture site)
-        {
-            this.site = site;
-            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer(), AllowAutoRedirect = false }) { Timeout = System.TimeSpan.FromMinutes(5) };
-            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
-        }
-
-        object Sql(string sql)
-        {
-            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
-            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
-            {
-                c.Open();
-                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
-            }
-        }
+        public PagesSigningPadTests(SiteFixture site) : base(site, redirect: false) { }
 
         /// <summary>A page method's answer (its "d"), called as the pages' scripts call it.</summary>
         string Call(string method, string json)

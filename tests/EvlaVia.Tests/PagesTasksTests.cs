@@ -10,38 +10,9 @@ namespace EvlaVia.Tests
     /// through TaskNotes.aspx, the task and its note seen by the member (TaskMain.aspx, DocumentTask.aspx), and the
     /// rules DocumentTask checks before it saves.</summary>
     [Collection("site")]
-    public class PagesTasksTests
+    public class PagesTasksTests : SitePage
     {
-        readonly SiteFixture site;
-        public PagesTasksTests(SiteFixture site) { this.site = site; }
-
-        object Sql(string sql)
-        {
-            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
-            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
-            {
-                c.Open();
-                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
-            }
-        }
-
-        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
-
-        string Post(HttpClient http, string page, string html, Dictionary<string, string> values)
-        {
-            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
-            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
-            if (!values.ContainsKey("__EVENTARGUMENT")) values["__EVENTARGUMENT"] = "";
-            return WebUtility.HtmlDecode(http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result);
-        }
-
-        HttpClient Login(string user)
-        {
-            var http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer() }) { Timeout = System.TimeSpan.FromMinutes(5) };
-            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
-            Post(http, "Default.aspx", http.GetStringAsync(site.Url + "Default.aspx").Result, new Dictionary<string, string> { { "txtUserName", user }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
-            return http;
-        }
+        public PagesTasksTests(SiteFixture site) : base(site, decode: true) { }
 
         /// <summary>The new task-out form's fields (title, due date, priority, all users listed).</summary>
         static Dictionary<string, string> TaskForm(string title, string due, params string[] more)
@@ -62,7 +33,7 @@ namespace EvlaVia.Tests
         public void ATaskGivenToAMemberWithANoteIsSeenByTheMember()
         {
             AddMember();
-            var admin = Login("ADMIN");
+            var admin = Session("ADMIN");
             const string page = "DocumentTask.aspx?TaskType=TO&TID=&FID=FL00000001";
             string form = admin.GetStringAsync(site.Url + page).Result;
             Assert.Contains("offer.txt", form);
@@ -83,7 +54,7 @@ namespace EvlaVia.Tests
             Assert.Matches("<td[^>]*>Check the offer</td>\\s*<td[^>]*>MEMBER</td>", list);
 
             // the member: the task among his tasks in, with the note
-            var member = Login("MEMBER");
+            var member = Session("MEMBER");
             Assert.Matches("<td[^>]*>Check the offer</td>\\s*<td[^>]*>ADMIN</td>", member.GetStringAsync(site.Url + "TaskMain.aspx").Result);
             string opened = member.GetStringAsync(site.Url + "DocumentTask.aspx?TaskType=TI&TID=" + task).Result;
             Assert.Matches("<td[^>]*>Please answer by Friday</td>", opened);
@@ -95,7 +66,7 @@ namespace EvlaVia.Tests
         public void ATaskWithoutAMemberOrWithAPastDueDateIsRefused()
         {
             AddMember();
-            var admin = Login("ADMIN");
+            var admin = Session("ADMIN");
             const string page = "DocumentTask.aspx?TaskType=TO&TID=";
             string form = admin.GetStringAsync(site.Url + page).Result;
             Assert.Contains("Please choose at least one user to assign the task to.", Post(admin, page, form, TaskForm("Nobody's task", "2031-03-01 10:00", "BtnSave", "Save")));

@@ -9,52 +9,14 @@ namespace EvlaVia.Tests
     /// <summary>The workflow design pages over HTTP: a new workflow with a step and a transition, started on a document
     /// and acted on; then the rules the design pages check.</summary>
     [Collection("site")]
-    public class PagesWorkflowDesignTests
+    public class PagesWorkflowDesignTests : SitePage
     {
-        readonly SiteFixture site;
-        readonly HttpClient http;
-        public PagesWorkflowDesignTests(SiteFixture site)
-        {
-            this.site = site;
-            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer(), AllowAutoRedirect = false }) { Timeout = System.TimeSpan.FromMinutes(5) };
-            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
-        }
-
-        object Sql(string sql)
-        {
-            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
-            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
-            {
-                c.Open();
-                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
-            }
-        }
-
-        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
-
-        string Get(string page) { return http.GetStringAsync(site.Url + page).Result; }
-
-        string Post(string page, string html, Dictionary<string, string> values)
-        {
-            // the page's hidden fields go back as the browser sends them
-            foreach (Match m in Regex.Matches(html, "<input type=\"hidden\" id=\"[^\"]*\" name=\"([^\"]*)\" value=\"([^\"]*)\""))
-                if (!values.ContainsKey(m.Groups[1].Value)) values[m.Groups[1].Value] = WebUtility.HtmlDecode(m.Groups[2].Value);
-            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
-            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
-            return http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result;
-        }
-
-        void LogIn()
-        {
-            string page0 = Get("Default.aspx");
-            Post("Default.aspx", page0, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
-            Get("Main.aspx");   // the explorer opens the workflow library's connection, as the program does
-        }
+        public PagesWorkflowDesignTests(SiteFixture site) : base(site, redirect: false, hidden: true) { }
 
         [Fact]
         public void AUserDesignsAWorkflowWithAStepAndATransitionAndStartsItOnADocument()
         {
-            LogIn();
+            LoginToExplorer();
             Sql("UPDATE USERMASTER SET FULLNAME = 'Site Administrator' WHERE USERID = 'UR0001'");
             const string wf = "WFNewWorkflow.aspx?MODE=N";
             string form = Get(wf);
@@ -99,7 +61,7 @@ namespace EvlaVia.Tests
         [Fact]
         public void TheDesignPagesRefuseDuplicateStepNamesAndAWorkflowWithoutAWayToItsEnd()
         {
-            LogIn();
+            LoginToExplorer();
             const string wf = "WFNewWorkflow.aspx?MODE=N";
             string form = Get(wf);
             string dup = Post(wf, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "CREATESTEPS##Check,check" }, { "txtWFName", "Twice" } });
@@ -120,7 +82,7 @@ namespace EvlaVia.Tests
         public void TheWorkflowListCopiesTheFocusedWorkflow()
         {
             Sql("INSERT INTO WFMASTER (WFID, WFNAME, WFDESC, CREATEDBY) VALUES ('WF00000951', 'Abstract review', 'One step', 'UR0001')");
-            LogIn();
+            LoginToExplorer();
             Post("WFList.aspx", Get("WFList.aspx"), new Dictionary<string, string> { { "__EVENTTARGET", "callbackMain" }, { "__EVENTARGUMENT", "CreateCopy" }, { "GrdMain$FocusedRow", "0" } });
             Assert.Equal(2, Sql("SELECT COUNT(*) FROM WFMASTER WHERE WFNAME = 'Abstract review'"));   // WFList sends the WFID alone
         }

@@ -9,47 +9,15 @@ namespace EvlaVia.Tests
     /// <summary>The workflow pages opened on a running workflow: delegating its step, its history and all its
     /// comments, its documents.</summary>
     [Collection("site")]
-    public class PagesWorkflowTasksTests
+    public class PagesWorkflowTasksTests : SitePage
     {
-        readonly SiteFixture site;
-        readonly HttpClient http;
-        public PagesWorkflowTasksTests(SiteFixture site)
-        {
-            this.site = site;
-            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer(), AllowAutoRedirect = false }) { Timeout = System.TimeSpan.FromMinutes(5) };
-            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
-        }
-
-        object Sql(string sql)
-        {
-            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
-            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
-            {
-                c.Open();
-                return new System.Data.SqlClient.SqlCommand(sql, c).ExecuteScalar();
-            }
-        }
-
-        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
-
-        string Get(string page) { return http.GetStringAsync(site.Url + page).Result; }
-
-        string Post(string page, string html, Dictionary<string, string> values)
-        {
-            foreach (Match m in Regex.Matches(html, "<input type=\"hidden\" id=\"[^\"]*\" name=\"([^\"]*)\" value=\"([^\"]*)\""))
-                if (!values.ContainsKey(m.Groups[1].Value)) values[m.Groups[1].Value] = WebUtility.HtmlDecode(m.Groups[2].Value);
-            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
-            if (!values.ContainsKey("__EVENTTARGET")) values["__EVENTTARGET"] = "";
-            return WebUtility.HtmlDecode(http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result);
-        }
+        public PagesWorkflowTasksTests(SiteFixture site) : base(site, redirect: false, hidden: true, decode: true) { }
 
         /// <summary>ADMIN logs in, opens the explorer and starts the one-step workflow wfid on offer.txt with a comment
         /// (WFInitiate's "COMMIT"); the new instance's id.</summary>
         string Start(string wfid, string stepid, string transid)
         {
-            string page0 = Get("Default.aspx");
-            Post("Default.aspx", page0, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
-            Get("Main.aspx");   // the explorer opens the workflow library's connection
+            LoginToExplorer();   // the explorer opens the workflow library's connection
             Sql("UPDATE USERMASTER SET FULLNAME = 'Site Administrator' WHERE USERID = 'UR0001'");
             if (Sql("SELECT COUNT(*) FROM USERMASTER WHERE USERID = 'UR0011'").ToString() == "0")
                 Sql("INSERT INTO USERMASTER (USERID, USERNAME, FULLNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR0011', 'REVIEWER', 'Rita Reviewer', PASSWARD, '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");

@@ -45,6 +45,16 @@ namespace EvlaVia.Tests
             File.Copy(Path.Combine(root, "tests", "EvlaVia.Tests", "site", "ApiToken.ashx"), Path.Combine(site, "ApiToken.ashx"), true);
         }
 
+        /// <summary>Runs SQL on the site's database (its SQL Server stand-in); the first value of the answer.</summary>
+        public object Sql(string sql)
+        {
+            using (var c = new SqlConnection("Data Source=127.0.0.1," + sqlPort + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
+            {
+                c.Open();
+                return new SqlCommand(sql, c).ExecuteScalar();
+            }
+        }
+
         void Run(string command)
         {
             var psi = new ProcessStartInfo("bash", "\"" + Path.Combine(root, "scripts", "website.sh") + "\" " + command) { UseShellExecute = false, RedirectStandardOutput = true, RedirectStandardError = true };

@@ -8,30 +8,9 @@ namespace EvlaVia.Tests
 {
     /// <summary>The site over HTTP: the login page, then the explorer with the repository's cabinets and files.</summary>
     [Collection("site")]
-    public class SiteTests
+    public class SiteTests : SitePage
     {
-        readonly SiteFixture site;
-        readonly HttpClient http;
-        public SiteTests(SiteFixture site)
-        {
-            this.site = site;
-            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer(), AllowAutoRedirect = false }) { Timeout = System.TimeSpan.FromMinutes(5) };
-            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");   // the explorer reads the browser's name
-        }
-
-        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
-
-        HttpResponseMessage Post(string page, string html, Dictionary<string, string> values)
-        {
-            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
-            return http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result;
-        }
-
-        HttpResponseMessage Login(string user, string password)
-        {
-            string page = http.GetStringAsync(site.Url + "Default.aspx").Result;
-            return Post("Default.aspx", page, new Dictionary<string, string> { { "txtUserName", user }, { "txtPassword", password }, { "btnLogin", "Login" } });
-        }
+        public SiteTests(SiteFixture site) : base(site, redirect: false) { }
 
         [Fact]
         public void LoginRefusesAWrongPasswordWithTheCodesMessage()
@@ -52,10 +31,10 @@ namespace EvlaVia.Tests
             string main = http.GetStringAsync(site.Url + "Main.aspx").Result;
             Assert.Contains("data-key=\"0\"", main);
             // a click on the documents root lists the cabinets, a click on the cabinet its files
-            string root = Post("Main.aspx", main, new Dictionary<string, string> { { "__EVENTTARGET", "" }, { "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##" }, { "TreeMain", "0" } }).Content.ReadAsStringAsync().Result;
+            string root = Send("Main.aspx", main, new Dictionary<string, string> { { "__EVENTTARGET", "" }, { "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##" }, { "TreeMain", "0" } }).Content.ReadAsStringAsync().Result;
             Assert.Contains("data-key=\"FD00000001\"", root);
             Assert.Matches("<td[^>]*>Contracts</td>", root);
-            string cabinet = Post("Main.aspx", root, new Dictionary<string, string> { { "__EVENTTARGET", "" }, { "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##" }, { "TreeMain", "FD00000001|0" } }).Content.ReadAsStringAsync().Result;
+            string cabinet = Send("Main.aspx", root, new Dictionary<string, string> { { "__EVENTTARGET", "" }, { "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##" }, { "TreeMain", "FD00000001|0" } }).Content.ReadAsStringAsync().Result;
             Assert.Matches("<td[^>]*>offer.txt</td>", cabinet);
             // the explorer finds the database objects its menus and grid read (else their errors come up as messages),
             // and its menus keep their state over the post-backs: the admin's e-form and e-mail sender items, their licences refused, stay hidden
@@ -68,7 +47,7 @@ namespace EvlaVia.Tests
             Assert.DoesNotContain("data-item-name=\"TIEforms\"", cabinet);
             Assert.DoesNotContain("data-item-name=\"TIEmailSender\"", main);
             // a click on the file's row selects it; the grid still lists the cabinet's files
-            string selected = Post("Main.aspx", cabinet, new Dictionary<string, string> { { "__EVENTTARGET", "GrdMain" }, { "__EVENTARGUMENT", "SELECT|0" }, { "TreeMain", "FD00000001|0" } }).Content.ReadAsStringAsync().Result;
+            string selected = Send("Main.aspx", cabinet, new Dictionary<string, string> { { "__EVENTTARGET", "GrdMain" }, { "__EVENTARGUMENT", "SELECT|0" }, { "TreeMain", "FD00000001|0" } }).Content.ReadAsStringAsync().Result;
             Assert.Matches("<td[^>]*>offer.txt</td>", selected);
         }
     }
