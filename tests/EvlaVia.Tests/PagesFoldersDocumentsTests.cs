@@ -25,13 +25,6 @@ namespace EvlaVia.Tests
             return Post("Main.aspx", main, new Dictionary<string, string> { { "__EVENTTARGET", target }, { "__EVENTARGUMENT", argument } });
         }
 
-        string Upload(string folder, string name, string text)
-        {
-            var form = new MultipartFormDataContent();
-            form.Add(new ByteArrayContent(Encoding.UTF8.GetBytes(text)), "file", name);
-            return http.PostAsync(site.Url + "UploadFile.aspx?FolderID=" + folder, form).Result.Content.ReadAsStringAsync().Result.Trim();
-        }
-
         /// <summary>A cabinet NAME (id FD0000070N) holding the folder "Inner" (FD0000070N+1).</summary>
         void Cabinet(int n, string name)
         {
@@ -44,8 +37,8 @@ namespace EvlaVia.Tests
         public void ADeletedDocumentAndADeletedFolderGoToTheRecycleBin()
         {
             Cabinet(701, "Drafts");
-            string doc = Upload("FD00000702", "draft.txt", "draft");
-            string kept = Upload("FD00000702", "kept.txt", "kept");
+            string doc = Upload("UploadFile.aspx?FolderID=FD00000702", "draft.txt", "draft");
+            string kept = Upload("UploadFile.aspx?FolderID=FD00000702", "kept.txt", "kept");
             Assert.Matches("^FL\\d{8}$", doc);
 
             Main("", "DeleteFileFolderList##" + doc + "##true");
@@ -68,7 +61,7 @@ namespace EvlaVia.Tests
         public void ADocumentSelectedInTheRecycleBinIsRestoredByTheToolbar()
         {
             Cabinet(731, "Binned");
-            string doc = Upload("FD00000732", "binned.txt", "binned");
+            string doc = Upload("UploadFile.aspx?FolderID=FD00000732", "binned.txt", "binned");
             Main("", "DeleteFileFolderList##" + doc + "##true");
             // the row clicked in the bin (its own post-back), then the toolbar's Restore (the callback panel's parameter)
             string bin = http.GetStringAsync(site.Url + "RecycleBin.aspx").Result;
@@ -87,7 +80,7 @@ namespace EvlaVia.Tests
         public void ADocumentCopiedIntoItsOwnFolderIsKeptUnderAFreeNameAndOneCutMovesUnlessTheNameIsTaken()
         {
             Cabinet(711, "Letters");
-            string doc = Upload("FD00000711", "letter.txt", "dear");
+            string doc = Upload("UploadFile.aspx?FolderID=FD00000711", "letter.txt", "dear");
             // copy into its own folder: both kept, the copy under the next free name, its content the same
             Main("TreeMain", "CutCopyFileFolderList##COPY##" + doc + "##FD00000711##x##FD00000711");
             Assert.Equal("dear", Encoding.UTF8.GetString((byte[])Sql("SELECT DOCUMENT FROM CONTAINER WHERE FOLDERID = 'FD00000711' AND FILENAME = 'letter (1).txt'")));
@@ -107,7 +100,7 @@ namespace EvlaVia.Tests
         public void ADocumentGetsTheOwnerPickedInChangeOwner()
         {
             Cabinet(721, "Owned");
-            string doc = Upload("FD00000721", "owned.txt", "mine");
+            string doc = Upload("UploadFile.aspx?FolderID=FD00000721", "owned.txt", "mine");
             string url = "ChangeOwner.aspx?FFID=" + doc + "&OWNERID=UR0001";
             string form = http.GetStringAsync(site.Url + url).Result;
             Assert.Contains("CLERK", form);

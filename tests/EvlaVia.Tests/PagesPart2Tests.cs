@@ -17,13 +17,6 @@ namespace EvlaVia.Tests
             Login();
         }
 
-        string Upload(string page, string name, string text)
-        {
-            var form = new MultipartFormDataContent();
-            form.Add(new ByteArrayContent(Encoding.UTF8.GetBytes(text)), "file", name);
-            return http.PostAsync(site.Url + page, form).Result.Content.ReadAsStringAsync().Result.Trim();
-        }
-
         string CabinetListing()
         {
             string main = http.GetStringAsync(site.Url + "Main.aspx").Result;

@@ -71,6 +71,14 @@ namespace EvlaVia.Tests
             return values;
         }
 
+        /// <summary>A file uploaded to PAGE as the explorer's drag-and-drop sends it; the answer.</summary>
+        protected string Upload(string page, string name, string text)
+        {
+            var form = new MultipartFormDataContent();
+            form.Add(new ByteArrayContent(System.Text.Encoding.UTF8.GetBytes(text)), "file", name);
+            return http.PostAsync(site.Url + page, form).Result.Content.ReadAsStringAsync().Result.Trim();
+        }
+
         protected HttpResponseMessage Login(string user = "ADMIN", string password = "x") =>
             Send("Default.aspx", Get("Default.aspx"), "txtUserName", user, "txtPassword", password, "btnLogin", "Login");
 
