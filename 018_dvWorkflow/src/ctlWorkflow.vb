@@ -85,11 +85,7 @@ Public Class ctlWorkflow
             If _chk IsNot Nothing Then gvWorkflow.Columns("ISVALID").ColumnEdit = _chk
             objWF.Dispose()
         Catch ex As Exception
-            If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Client, ex)
-            ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Server, ex)
-            End If
+            LogError(ex)
         End Try
     End Sub
     Private Sub btnNew_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnNew.Click
@@ -98,11 +94,7 @@ Public Class ctlWorkflow
             If frm.ShowDialog() = DialogResult.OK Then FillWorkflow()
             frm.Dispose()
         Catch ex As Exception
-            If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Client, ex)
-            ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Server, ex)
-            End If
+            LogError(ex)
         Finally
             OptimizeMemory()
         End Try
@@ -114,11 +106,7 @@ Public Class ctlWorkflow
             frm.Dispose()
             FillWorkflow()
         Catch ex As Exception
-            If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Client, ex)
-            ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Server, ex)
-            End If
+            LogError(ex)
         Finally
             OptimizeMemory()
         End Try
@@ -141,11 +129,7 @@ Public Class ctlWorkflow
                 frm.Dispose()
             End If
         Catch ex As Exception
-            If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Client, ex)
-            ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Server, ex)
-            End If
+            LogError(ex)
         Finally
             OptimizeMemory()
         End Try
@@ -157,11 +141,7 @@ Public Class ctlWorkflow
             If frm.ShowDialog() = DialogResult.OK Then FillWorkflow()
             frm.Dispose()
         Catch ex As Exception
-            If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Client, ex)
-            ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Server, ex)
-            End If
+            LogError(ex)
         End Try
     End Sub
     ''' <summary>
@@ -183,13 +163,19 @@ Public Class ctlWorkflow
             If blnDelete AndAlso objWF.SaveWorkflow(SaveMode.Delete, objWF) Then FillWorkflow()
             objWF.Dispose()
         Catch ex As Exception
-            If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Client, ex)
-            ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Server, ex)
-            End If
+            LogError(ex)
         Finally
             OptimizeMemory()
         End Try
+    End Sub
+    ''' <summary>
+    ''' Logs to the client or server log by ControlUseAt; other places log nothing.
+    ''' </summary>
+    Private Sub LogError(ByVal ex As Exception)
+        If _controlUseAt = UseAt.Client Then
+            WriteLogError(LogLocation.Client, ex)
+        ElseIf _controlUseAt = UseAt.Server Then
+            WriteLogError(LogLocation.Server, ex)
+        End If
     End Sub
 End Class
