@@ -641,9 +641,7 @@ Namespace MelranexWorkflow
         Public Function SaveUserAction(ByVal AssignType As WFAssignType, ByVal InstanceID As Integer, ByVal CompletionType As WFCompletion_Cancel_Type,
                                        ByVal CurrentStepID As String, ByVal Participants As String, ByVal NextParticipants As String) As Boolean
             Try
-                Dim objTrans As New WFStepTransitions
-                Dim dtT As DataTable = QueryTable("SELECT * FROM WFSTEPTRANSITIONS WHERE TRANSID=@T", "T", TransID)
-                If dtT.Rows.Count > 0 Then FillFromRow(objTrans, dtT.Rows(0))
+                Dim objTrans As New WFStepTransitions(TransID)
                 Dim objStep As New WFSteps(CurrentStepID)
                 UserActionID = CInt(NextID("WFUSERACTIONS", "USERACTIONID", "", 1))
                 ActionDate = Now
