@@ -1,4 +1,5 @@
 using DevExpress.XtraReports.UI;
+using static rptSharedHistory;
 
 /// <summary>
 /// A request link's history (rptShareHistory.aspx, LINK=RL; written from its callers): the link, its creator, location and limits above; the recipients it was sent to (DetailReport1) and the uploads (DetailReport2) below.
@@ -43,12 +44,5 @@ public class rptRequestLinkHistory : XtraReport
 		xrIP = Label(DetailReport2Row, "xrIP");
 		DetailReport2.Bands.Add(DetailReport2Row);
 		Bands.Add(DetailReport2);
-	}
-
-	static XRLabel Label(Band band, string name)
-	{
-		var label = new XRLabel { Name = name };
-		band.Controls.Add(label);
-		return label;
 	}
 }

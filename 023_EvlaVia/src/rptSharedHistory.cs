@@ -49,7 +49,8 @@ public class rptSharedHistory : XtraReport
 		Bands.Add(DetailReport2);
 	}
 
-	static XRLabel Label(Band band, string name)
+	/// <summary>A label named name in band; rptRequestLinkHistory builds its own the same way.</summary>
+	internal static XRLabel Label(Band band, string name)
 	{
 		var label = new XRLabel { Name = name };
 		band.Controls.Add(label);
