@@ -36,11 +36,7 @@ Public Module DVUserModule
         Try
             frm.Icon = newImage
         Catch ex As Exception
-            If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Client, ex)
-            ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Server, ex)
-            End If
+            LogByUseAt(ex)
         End Try
     End Sub
 
@@ -48,11 +44,7 @@ Public Module DVUserModule
         Try
             Return LocRM.GetString(tag)
         Catch ex As Exception
-            If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Client, ex)
-            ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Server, ex)
-            End If
+            LogByUseAt(ex)
             Return ""
         End Try
     End Function
@@ -88,11 +80,7 @@ Public Module DVUserModule
                 ADPassword = dtADsettings.Rows(i)("ADPASSWORD").ToString
             Next
         Catch ex As Exception
-            If _controlUseAt = UseAt.Client Then
-                WriteLogError(LogLocation.Client, ex)
-            ElseIf _controlUseAt = UseAt.Server Then
-                WriteLogError(LogLocation.Server, ex)
-            End If
+            LogByUseAt(ex)
         End Try
     End Sub
 
@@ -220,14 +208,21 @@ Public Module DVUserModule
     End Sub
 
     ''' <summary>
-    ''' Logs to the client or server log by ControlUseAt (other places log nothing) and shows the error when show_error is on.
+    ''' Logs to the client or server log by ControlUseAt; other places log nothing.
     ''' </summary>
-    Friend Sub LogError(ByVal ex As Exception)
+    Friend Sub LogByUseAt(ByVal ex As Exception)
         If _controlUseAt = UseAt.Client Then
             WriteLogError(LogLocation.Client, ex)
         ElseIf _controlUseAt = UseAt.Server Then
             WriteLogError(LogLocation.Server, ex)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Logs as LogByUseAt does and shows the error when show_error is on.
+    ''' </summary>
+    Friend Sub LogError(ByVal ex As Exception)
+        LogByUseAt(ex)
         If show_error Then MessageBox.Show(ex.ToString)
     End Sub
 
