@@ -77,16 +77,15 @@ Public Class ADUserControl
     Private Sub SaveADUser()
         Try
             If txtUser.Text.Trim = "" Then
-                XtraMessageBox.Show(Me, Message("GU22"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                btnBrowse.Focus()
+                Refuse(Me, "GU22", btnBrowse)
                 Exit Sub
             End If
             If UserNameTaken(txtUser.Text.Trim, "") Then
-                XtraMessageBox.Show(Me, Message("GU6"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Refuse(Me, "GU6")
                 Exit Sub
             End If
             If UserLimitReached(chkReadOnly.Checked, openFor, NamedUser, ReadonllyUser) Then
-                XtraMessageBox.Show(Me, Message("GU18"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Refuse(Me, "GU18")
                 Exit Sub
             End If
             ' No password is kept: the domain checks it at sign-in.

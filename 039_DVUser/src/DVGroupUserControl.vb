@@ -75,14 +75,12 @@ Public Class DVGroupUserControl
     Private Sub SaveGroup()
         Try
             If txtName.Text.Trim = "" Then
-                XtraMessageBox.Show(Me, Message("A50"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                txtName.Focus()
+                Refuse(Me, "A50", txtName)
                 Exit Sub
             End If
             Dim gid As String = If(intsavemode = 2, strgid, "")
             If CInt(objDB.storeProcedureScalar("CHECKGROUPNAME", New ArrayList From {"GNAME", "GID"}, New ArrayList From {txtName.Text.Trim, gid})) > 0 Then
-                XtraMessageBox.Show(Me, Message("GU5"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                txtName.Focus()
+                Refuse(Me, "GU5", txtName)
                 Exit Sub
             End If
             ' Each member id followed by a comma.

@@ -144,24 +144,21 @@ Public Class DVUserControl
     Private Sub cmdSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdSave.Click
         Try
             If intSaveMode = 1 AndAlso UserLimitReached(chkReadOnly.Checked, openFor, NamedUser, ReadonllyUser) Then
-                XtraMessageBox.Show(Me, Message("GU18"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Refuse(Me, "GU18")
                 Exit Sub
             End If
             If Trim(txtUser.Text) = "" Then
-                XtraMessageBox.Show(Me, Message("GU11"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                txtUser.Focus()
+                Refuse(Me, "GU11", txtUser)
                 Exit Sub
             End If
             If Checkstring(txtUser.Text.Trim(), "\/:*?<>,|""") Then
-                XtraMessageBox.Show(Me, Message("GU25"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                txtUser.Focus()
+                Refuse(Me, "GU25", txtUser)
                 Exit Sub
             End If
             ' The password is given only for a new user.
             If intSaveMode = 1 Then
                 If Trim(txtPwd.Text) = "" Then
-                    XtraMessageBox.Show(Me, Message("GU7"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    txtPwd.Focus()
+                    Refuse(Me, "GU7", txtPwd)
                     Exit Sub
                 End If
                 If Not CheckPasswordStrength(txtPwd.Text.Trim) Then
@@ -177,18 +174,15 @@ Public Class DVUserControl
                 End If
             End If
             If Trim(txtFullName.Text) = "" Then
-                XtraMessageBox.Show(Me, Message("GU24"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                txtFullName.Focus()
+                Refuse(Me, "GU24", txtFullName)
                 Exit Sub
             End If
             If Not Regex.Match(txtEmail.Text, "^([\w-]+\.)*?[\w-]+@[\w-]+\.([\w-]+\.)*?[\w]+$").Success Then
-                XtraMessageBox.Show(Me, Message("LC7"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                txtEmail.Focus()
+                Refuse(Me, "LC7", txtEmail)
                 Exit Sub
             End If
             If UserNameTaken(txtUser.Text.Trim, If(intSaveMode = 2, UserID, "")) Then
-                XtraMessageBox.Show(Me, Message("GU6"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                txtUser.Focus()
+                Refuse(Me, "GU6", txtUser)
                 Exit Sub
             End If
             Dim strPwd As String = If(intSaveMode = 1, EncryptString(Trim(txtPwd.Text), "<encryption-key>"), "")

@@ -227,6 +227,14 @@ Public Module DVUserModule
     End Sub
 
     ''' <summary>
+    ''' Tells the user why a save stops (the message tag) and puts the cursor in box, where one is given.
+    ''' </summary>
+    Friend Sub Refuse(ByVal owner As Control, ByVal tag As String, Optional ByVal box As Control = Nothing)
+        XtraMessageBox.Show(owner, Message(tag), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        If box IsNot Nothing Then box.Focus()
+    End Sub
+
+    ''' <summary>
     ''' True when a live internal or external user other than uid already has this name, ignoring case.
     ''' </summary>
     Friend Function UserNameTaken(ByVal uname As String, ByVal uid As String) As Boolean
