@@ -548,22 +548,8 @@ Partial Public Class frmServer
     ''' use stays.
     ''' </summary>
     Private Sub cmdDeleteProf_Click(sender As Object, e As EventArgs) Handles cmdDeleteProf.Click
-        Try
-            If gvProfile.FocusedRowHandle < 0 Then Exit Sub
-            Dim id As New ArrayList From {CStr(gvProfile.GetFocusedRowCellValue("PROFILEID"))}
-            If CInt(ParamTable("SELECT COUNT(*) FROM FOLDERSTRUCTURE WHERE PROFID=@P0", id(0)).Rows(0)(0)) > 0 Then
-                XtraMessageBox.Show(Message("PP3"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                Exit Sub
-            End If
-            If XtraMessageBox.Show(Message("PP1"), strDVTitleServer, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
-            For Each t As String In {"PROFILEPROPERTIES", "PROFILEPROPMAPPING", "EXT_PROFILE_DETAIL", "PROFILE"}
-                objDB.cmdExecuteNonQuery("DELETE FROM " & t & " WHERE PROFILEID=@ID", New ArrayList From {"ID"}, id)
-            Next
-            FillProfile()
-        Catch ex As Exception
-            WriteLogServer(ex.ToString)
-            If Show_Error Then MessageBox.Show(ex.ToString)
-        End Try
+        DeleteUnused(gvProfile, "PROFILEID", "SELECT COUNT(*) FROM FOLDERSTRUCTURE WHERE PROFID=@P0", "PP3", "PP1", AddressOf FillProfile,
+                     "PROFILEPROPERTIES", "PROFILEPROPMAPPING", "EXT_PROFILE_DETAIL", "PROFILE")
     End Sub
 
     Private Sub cmdAddProp_Click(sender As Object, e As EventArgs) Handles cmdAddProp.Click
@@ -576,18 +562,28 @@ Partial Public Class frmServer
 
     ''' <summary>Deletes an index with its values; one that a profile lists stays.</summary>
     Private Sub cmdDelProp_Click(sender As Object, e As EventArgs) Handles cmdDelProp.Click
+        DeleteUnused(gvProperty, "PROPERTYID", "SELECT COUNT(*) FROM PROFILEPROPERTIES WHERE PROPERTYID=@P0", "PP4", "PP2", AddressOf FillProperties,
+                     "PROPERTYVALUE", "EXTERNAL_PROPERTIES", "PROPERTIES")
+    End Sub
+
+    ''' <summary>
+    ''' Deletes the focused row of gv, by its key column, from each of tables once the user agrees to askTag, then
+    ''' refills the list; while countSql counts the key in use, inUseTag is shown instead.
+    ''' </summary>
+    Private Sub DeleteUnused(ByVal gv As DevExpress.XtraGrid.Views.Grid.GridView, ByVal key As String, ByVal countSql As String, ByVal inUseTag As String,
+                             ByVal askTag As String, ByVal refill As System.Action, ByVal ParamArray tables() As String)
         Try
-            If gvProperty.FocusedRowHandle < 0 Then Exit Sub
-            Dim id As New ArrayList From {CStr(gvProperty.GetFocusedRowCellValue("PROPERTYID"))}
-            If CInt(ParamTable("SELECT COUNT(*) FROM PROFILEPROPERTIES WHERE PROPERTYID=@P0", id(0)).Rows(0)(0)) > 0 Then
-                XtraMessageBox.Show(Message("PP4"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            If gv.FocusedRowHandle < 0 Then Exit Sub
+            Dim id As New ArrayList From {CStr(gv.GetFocusedRowCellValue(key))}
+            If CInt(ParamTable(countSql, id(0)).Rows(0)(0)) > 0 Then
+                XtraMessageBox.Show(Message(inUseTag), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
             End If
-            If XtraMessageBox.Show(Message("PP2"), strDVTitleServer, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
-            For Each t As String In {"PROPERTYVALUE", "EXTERNAL_PROPERTIES", "PROPERTIES"}
-                objDB.cmdExecuteNonQuery("DELETE FROM " & t & " WHERE PROPERTYID=@ID", New ArrayList From {"ID"}, id)
+            If XtraMessageBox.Show(Message(askTag), strDVTitleServer, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
+            For Each t As String In tables
+                objDB.cmdExecuteNonQuery("DELETE FROM " & t & " WHERE " & key & "=@ID", New ArrayList From {"ID"}, id)
             Next
-            FillProperties()
+            refill()
         Catch ex As Exception
             WriteLogServer(ex.ToString)
             If Show_Error Then MessageBox.Show(ex.ToString)
