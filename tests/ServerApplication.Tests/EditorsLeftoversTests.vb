@@ -6,49 +6,12 @@ Imports Server_Application
 ' entered with their index's editors, a copy of an e-mail capture job.
 <Collection("db")>
 Public Class EditorsLeftoversTests
-    Private Shared ReadOnly MainModule As Type = GetType(frmServer).Assembly.GetType("Server_Application.MainModule")
-
     Private ReadOnly fx As SqlServerFixture
 
     Public Sub New(fx As SqlServerFixture)
         Me.fx = fx
-        System.Data.SqlClient.SqlConnection.ClearAllPools()
-        M("connectionString") = SqlServerFixture.ConnectionString
-        M("objDB") = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
-        M("strUserId") = "UR0001"
-        fx.SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\DVSB\Server", "SQLInstanceName", "127.0.0.1," & SqlServerFixture.Port)
-        fx.SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\DVSB\Server", "DocsLocation", Path.GetTempPath())
+        Connect(fx)
         fx.SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\DVSB\Server", "LNCULTURE", "en-US")
-    End Sub
-
-    Private Shared Property M(ByVal name As String) As Object
-        Get
-            Return MainModule.GetField(name).GetValue(Nothing)
-        End Get
-        Set(value As Object)
-            MainModule.GetField(name).SetValue(Nothing, Convert.ChangeType(value, MainModule.GetField(name).FieldType))
-        End Set
-    End Property
-
-    Private Shared Function Open(ByVal node As String) As frmServer
-        Dim f As New frmServer
-        f.Show()
-        Dim tree As DevExpress.XtraTreeList.TreeList = Boxes.Find(Of DevExpress.XtraTreeList.TreeList)(f, "trvleft")
-        tree.SetFocusedNode(tree.GetNodeList().First(Function(n) CStr(n.GetValue(0)) = New Resources.ResourceManager("Server_Application.Resources", GetType(frmServer).Assembly).GetString(node)))
-        Return f
-    End Function
-
-    Private Shared Function View(ByVal f As Control, ByVal grid As String) As GridView
-        Return CType(Boxes.Find(Of DevExpress.XtraGrid.GridControl)(f, grid).MainView, GridView)
-    End Function
-
-    Private Shared Function Rows(ByVal gv As GridView, ByVal col As String) As List(Of String)
-        Return Enumerable.Range(0, gv.RowCount).Select(Function(i) CStr(gv.GetRowCellValue(i, col))).ToList
-    End Function
-
-    Private Shared Sub Click(ByVal f As Control, ByVal button As String)
-        Boxes.Find(Of SimpleButton)(f, button).PerformClick()
-        Application.DoEvents()
     End Sub
 
     Private Shared Function AllControls(ByVal c As Control) As IEnumerable(Of Control)

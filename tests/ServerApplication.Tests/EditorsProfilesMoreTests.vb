@@ -5,42 +5,13 @@ Imports Server_Application
 ' The profile dialog's further jobs as the Profiles tab opens it: external index rules made and opened again.
 <Collection("db")>
 Public Class EditorsProfilesMoreTests
-    Private Shared ReadOnly MainModule As Type = GetType(frmServer).Assembly.GetType("Server_Application.MainModule")
-
     Private ReadOnly fx As SqlServerFixture
 
     Public Sub New(fx As SqlServerFixture)
         Me.fx = fx
-        System.Data.SqlClient.SqlConnection.ClearAllPools()
-        M("connectionString") = SqlServerFixture.ConnectionString
-        M("objDB") = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
-        M("strUserId") = "UR0001"
+        Connect(fx)
         M("dbUserName") = New System.Data.SqlClient.SqlConnectionStringBuilder(SqlServerFixture.ConnectionString).UserID
-        fx.SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\DVSB\Server", "SQLInstanceName", "127.0.0.1," & SqlServerFixture.Port)
-        fx.SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\DVSB\Server", "DocsLocation", Path.GetTempPath())
         fx.SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\DVSB\Server", "LNCULTURE", "en-US")
-    End Sub
-
-    Private Shared Property M(ByVal name As String) As Object
-        Get
-            Return MainModule.GetField(name).GetValue(Nothing)
-        End Get
-        Set(value As Object)
-            MainModule.GetField(name).SetValue(Nothing, Convert.ChangeType(value, MainModule.GetField(name).FieldType))
-        End Set
-    End Property
-
-    Private Shared Function View(ByVal f As Form, ByVal grid As String) As GridView
-        Return CType(Boxes.Find(Of DevExpress.XtraGrid.GridControl)(f, grid).MainView, GridView)
-    End Function
-
-    Private Shared Function Rows(ByVal gv As GridView, ByVal col As String) As List(Of String)
-        Return Enumerable.Range(0, gv.RowCount).Select(Function(i) CStr(gv.GetRowCellValue(i, col))).ToList
-    End Function
-
-    Private Shared Sub Click(ByVal f As Form, ByVal button As String)
-        Boxes.Find(Of SimpleButton)(f, button).PerformClick()
-        Application.DoEvents()
     End Sub
 
     ' An independent rule made from the New rule menu is saved with the profile for the index it fills.
@@ -48,11 +19,7 @@ Public Class EditorsProfilesMoreTests
     Public Sub AnIndependentRuleIsSavedWithTheProfile()
         Dim index As String = "i" & Guid.NewGuid.ToString("N").Substring(0, 8)
         Dim profile As String = "p" & Guid.NewGuid.ToString("N").Substring(0, 8)
-        Dim f As New frmServer
-        f.Show()
-        Dim tree As DevExpress.XtraTreeList.TreeList = Boxes.Find(Of DevExpress.XtraTreeList.TreeList)(f, "trvleft")
-        Dim caption As String = New Resources.ResourceManager("Server_Application.Resources", GetType(frmServer).Assembly).GetString("frmServer_trvLeft_Node7")
-        tree.SetFocusedNode(tree.GetNodeList().First(Function(n) CStr(n.GetValue(0)) = caption))
+        Dim f As frmServer = Open("frmServer_trvLeft_Node7")
         Dim tabs As DevExpress.XtraTab.XtraTabControl = Boxes.Find(Of DevExpress.XtraTab.XtraTabControl)(f, "tcProfileProperty")
         Using b As New Boxes(DialogResult.Yes)
             tabs.SelectedTabPage = Boxes.Find(Of DevExpress.XtraTab.XtraTabPage)(f, "XtraTabPage3")
@@ -127,11 +94,7 @@ Public Class EditorsProfilesMoreTests
     <Fact>
     Public Sub AMaskAddedFromTheIndexDialogIsStored()
         Dim mask As String = "m" & Guid.NewGuid.ToString("N").Substring(0, 8)
-        Dim f As New frmServer
-        f.Show()
-        Dim tree As DevExpress.XtraTreeList.TreeList = Boxes.Find(Of DevExpress.XtraTreeList.TreeList)(f, "trvleft")
-        Dim caption As String = New Resources.ResourceManager("Server_Application.Resources", GetType(frmServer).Assembly).GetString("frmServer_trvLeft_Node7")
-        tree.SetFocusedNode(tree.GetNodeList().First(Function(n) CStr(n.GetValue(0)) = caption))
+        Dim f As frmServer = Open("frmServer_trvLeft_Node7")
         Boxes.Find(Of DevExpress.XtraTab.XtraTabControl)(f, "tcProfileProperty").SelectedTabPage = Boxes.Find(Of DevExpress.XtraTab.XtraTabPage)(f, "XtraTabPage3")
         Using b As New Boxes(DialogResult.Yes)
             b.On(Of frmAddMask)(Sub(d)

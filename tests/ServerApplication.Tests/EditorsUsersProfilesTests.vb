@@ -7,8 +7,6 @@ Imports Server_Application
 ' folders and advanced imports, e-mail capture.
 <Collection("db")>
 Public Class EditorsUsersProfilesTests
-    Private Shared ReadOnly MainModule As Type = GetType(frmServer).Assembly.GetType("Server_Application.MainModule")
-
     Private ReadOnly fx As SqlServerFixture
 
     Private Sub fxSet(ByVal name As String, ByVal value As String)
@@ -17,11 +15,7 @@ Public Class EditorsUsersProfilesTests
 
     Public Sub New(fx As SqlServerFixture)
         Me.fx = fx
-        ' Pooled connections opened before another test dropped and made the database again still point at the old one.
-        System.Data.SqlClient.SqlConnection.ClearAllPools()
-        M("connectionString") = SqlServerFixture.ConnectionString
-        M("objDB") = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
-        M("strUserId") = "UR0001"
+        Connect(fx)
         ' The administrator as setup leaves it.
         If CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM USERMASTER WHERE USERID='UR0001'")) = 0 Then
             SqlServerFixture.Scalar("INSERT INTO USERMASTER (USERID,USERNAME,DELFLAG,ACTIVE,AUTHENTICATION,USERTYPE,READONLYUSER,PASSWARD) VALUES ('UR0001','ADMIN','1',1,0,0,0,'')")
@@ -29,44 +23,11 @@ Public Class EditorsUsersProfilesTests
         If CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM GROUPMASTER WHERE GROUPID='GR0001'")) = 0 Then
             SqlServerFixture.Scalar("INSERT INTO GROUPMASTER (GROUPID,GROUPNAME) VALUES ('GR0001','Administrators')")
         End If
-        ' The main window reads the settings that setup leaves.
-        fx.SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\DVSB\Server", "SQLInstanceName", "127.0.0.1," & SqlServerFixture.Port)
-        fx.SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\DVSB\Server", "DocsLocation", Path.GetTempPath())
     End Sub
-
-    Private Shared Function Res(ByVal name As String) As String
-        Return New Resources.ResourceManager("Server_Application.Resources", GetType(frmServer).Assembly).GetString(name)
-    End Function
-
-    Private Shared Property M(ByVal name As String) As Object
-        Get
-            Return MainModule.GetField(name).GetValue(Nothing)
-        End Get
-        Set(value As Object)
-            MainModule.GetField(name).SetValue(Nothing, Convert.ChangeType(value, MainModule.GetField(name).FieldType))
-        End Set
-    End Property
-
-    ' The main window on the tab of a tree node (its caption's resource name).
-    Private Shared Function Open(ByVal node As String) As frmServer
-        Dim f As New frmServer
-        f.Show()
-        Dim tree As DevExpress.XtraTreeList.TreeList = Boxes.Find(Of DevExpress.XtraTreeList.TreeList)(f, "trvleft")
-        tree.SetFocusedNode(tree.GetNodeList().First(Function(n) CStr(n.GetValue(0)) = Res(node)))
-        Return f
-    End Function
 
     Private Shared Sub Page(ByVal f As Form, ByVal tabs As String, ByVal page As String)
         Boxes.Find(Of DevExpress.XtraTab.XtraTabControl)(f, tabs).SelectedTabPage = Boxes.Find(Of DevExpress.XtraTab.XtraTabPage)(f, page)
     End Sub
-
-    Private Shared Function View(ByVal f As Form, ByVal grid As String) As GridView
-        Return CType(Boxes.Find(Of DevExpress.XtraGrid.GridControl)(f, grid).MainView, GridView)
-    End Function
-
-    Private Shared Function Rows(ByVal gv As GridView, ByVal col As String) As List(Of String)
-        Return Enumerable.Range(0, gv.RowCount).Select(Function(i) CStr(gv.GetRowCellValue(i, col))).ToList
-    End Function
 
     Private Shared Sub Focus(ByVal gv As GridView, ByVal col As String, ByVal value As String)
         gv.FocusedRowHandle = Rows(gv, col).IndexOf(value)
