@@ -32,7 +32,7 @@ Public Class Archive
                 Dim profiles() As String = If(basis = BasedOn.ProfileIndexDate, {policy("PROFILEID").ToString}, policy("APPLIEDTO").ToString.Split(","c))
                 Dim indexDates As New Dictionary(Of String, Date)
                 If basis = BasedOn.ProfileIndexDate Then
-                    For Each p As DataRow In Query("SELECT FILEID, PROPERTYVALUE FROM FILEPROPERTIES WHERE PROPERTYID = @ID", policy("INDEXID")).Rows
+                    For Each p As DataRow In Query(objDB, "SELECT FILEID, PROPERTYVALUE FROM FILEPROPERTIES WHERE PROPERTYID = @ID", "ID", policy("INDEXID")).Rows
                         If IsDate(p("PROPERTYVALUE")) Then indexDates(p("FILEID").ToString) = CDate(p("PROPERTYVALUE"))
                     Next
                 End If
@@ -63,17 +63,6 @@ Public Class Archive
             End Try
         Next
     End Sub
-
-    Private Function Query(ByVal sql As String, ByVal id As Object) As DataTable
-        Dim dt As New DataTable
-        Using cmd As New SqlClient.SqlCommand(sql, objDB.sqlcon)
-            cmd.Parameters.AddWithValue("@ID", id)
-            Using da As New SqlClient.SqlDataAdapter(cmd)
-                da.Fill(dt)
-            End Using
-        End Using
-        Return dt
-    End Function
 
     ''' <summary>Runs sql with the name/value pairs given as its parameters.</summary>
     Private Sub Exec(ByVal sql As String, ParamArray pairs() As Object)

@@ -52,7 +52,7 @@ Public Class WFEmail
                     End If
                 ElseIf CBool(dr("ENABLEAUTOTRANSITION")) AndAlso CInt(dr("AUTOTRANSFLG")) = AutomaticTransitionFlag.Digitalsigned AndAlso Not IsDBNull(dr("ASSIGNEDDATE")) Then
                     For Each id As String In Documents(dr)
-                        If CInt(Query("SELECT COUNT(*) FROM SIGNATURE_LOG WHERE FILEID = @ID AND SIGN_TIME >= @SINCE", "ID", id, "SINCE", dr("ASSIGNEDDATE")).Rows(0)(0)) > 0 Then
+                        If CInt(Query(objDB, "SELECT COUNT(*) FROM SIGNATURE_LOG WHERE FILEID = @ID AND SIGN_TIME >= @SINCE", "ID", id, "SINCE", dr("ASSIGNEDDATE")).Rows(0)(0)) > 0 Then
                             AutoTransition(dr("PROCESSID"), dr("AUTOTRANSMODE"), dr("AUTOTRANSTO").ToString)
                             Exit For
                         End If
@@ -104,7 +104,7 @@ Public Class WFEmail
         For Each id As String In Documents(dr)
             Dim sql As String = If(id.StartsWith("FD"), "SELECT PROPERTYVALUE FROM FOLDERPROPERTIES WHERE FOLDERID = @ID AND PROPERTYID = @PROP",
                                    "SELECT PROPERTYVALUE FROM FILEPROPERTIES WHERE FILEID = @ID AND PROPERTYID = @PROP")
-            For Each v As DataRow In Query(sql, "ID", id, "PROP", dr("AUTOTRANSINDEXES").ToString).Rows
+            For Each v As DataRow In Query(objDB, sql, "ID", id, "PROP", dr("AUTOTRANSINDEXES").ToString).Rows
                 Dim value As String = v(0).ToString.Trim
                 Dim n1, n2 As Double, d1, d2 As Date, c As Integer
                 If Double.TryParse(value, n1) AndAlso Double.TryParse(wanted, n2) Then
@@ -126,19 +126,6 @@ Public Class WFEmail
             Next
         Next
         Return False
-    End Function
-
-    Private Function Query(ByVal sql As String, ByVal ParamArray nameValues() As Object) As DataTable
-        Dim dt As New DataTable
-        Using cmd As New SqlClient.SqlCommand(sql, objDB.sqlcon)
-            For i As Integer = 0 To nameValues.Length - 1 Step 2
-                cmd.Parameters.AddWithValue("@" & CStr(nameValues(i)), nameValues(i + 1))
-            Next
-            Using da As New SqlClient.SqlDataAdapter(cmd)
-                da.Fill(dt)
-            End Using
-        End Using
-        Return dt
     End Function
 
     Private Sub SetFlag(ByVal column As String, ByVal processId As Object)

@@ -54,9 +54,9 @@ Public Class watchfolder
         Dim since As Date = If(IsDBNull(dr("LASTMODIFYDATETIME")), Date.MinValue, CDate(dr("LASTMODIFYDATETIME")))
         Dim newest As Date = since, waiting As Date = Date.MaxValue
         Dim extensions() As String = dr("FILTEREXTENSION").ToString.ToUpper(Cl_En).Replace("*", "").Replace(".", "").Split(New Char() {","c, ";"c}, StringSplitOptions.RemoveEmptyEntries)
-        If Query("SELECT FOLDERID FROM FOLDERSTRUCTURE WHERE FOLDERID = @FOLDERID", "FOLDERID", dr("LOCATION").ToString.Trim).Rows.Count = 0 Then Exit Sub
+        If Query(objDB, "SELECT FOLDERID FROM FOLDERSTRUCTURE WHERE FOLDERID = @FOLDERID", "FOLDERID", dr("LOCATION").ToString.Trim).Rows.Count = 0 Then Exit Sub
         Dim props As New Dictionary(Of String, String)
-        For Each p As DataRow In Query("SELECT PROPERTYID, PROPERTYVALUE FROM WATCHFOLDERPROPERTY WHERE WFID = @WFID", "WFID", dr("WFID")).Rows
+        For Each p As DataRow In Query(objDB, "SELECT PROPERTYID, PROPERTYVALUE FROM WATCHFOLDERPROPERTY WHERE WFID = @WFID", "WFID", dr("WFID")).Rows
             props(p("PROPERTYID").ToString) = p("PROPERTYVALUE").ToString
         Next
         Dim advanced As Boolean = CBool(dr("ADVANCEDIMPORT"))
@@ -143,14 +143,14 @@ Public Class watchfolder
         End If
         Dim props As New Dictionary(Of String, String)(fixedProps)
         If row IsNot Nothing Then
-            For Each m As DataRow In Query("SELECT PROPERTYID, CAPTUREDINDEX, FORMAT FROM WATCHFOLDERPROP_MAPPING WHERE WFID = @WFID", "WFID", dr("WFID")).Rows
+            For Each m As DataRow In Query(objDB, "SELECT PROPERTYID, CAPTUREDINDEX, FORMAT FROM WATCHFOLDERPROP_MAPPING WHERE WFID = @WFID", "WFID", dr("WFID")).Rows
                 If row.Table.Columns.Contains(m("CAPTUREDINDEX").ToString) Then props(m("PROPERTYID").ToString) = Value(row(m("CAPTUREDINDEX").ToString).ToString, m("FORMAT").ToString)
             Next
         End If
         Dim propertyIds As String = String.Concat(props.Keys.Select(Function(k) k & ","))
         Dim propertyValues As String = String.Concat(props.Values.Select(Function(v) v & "♠"))
         Dim folderId As String = Destination(dr, strFile, row, advanced)
-        Dim folder As DataTable = Query("SELECT SECURITYID, AUDITID FROM FOLDERSTRUCTURE WHERE FOLDERID = @FOLDERID", "FOLDERID", folderId)
+        Dim folder As DataTable = Query(objDB, "SELECT SECURITYID, AUDITID FROM FOLDERSTRUCTURE WHERE FOLDERID = @FOLDERID", "FOLDERID", folderId)
         Dim keep As Boolean = CBool(dr("KEEPORIGINALDATE"))
         Dim names As New ArrayList From {"OPERATION", "FILE_STATUS", "FID", "FNAME", "FSIZE", "UID", "VERNOTE", "PAGECOUNT", "OCRFLAG", "SEID", "ATID",
             "PROFILEID", "PROPERTYIDS", "PROPERTYVALS", "CREATEDDATE", "MODIFIEDDATE", "ACCESSEDDATE", "DOCUMENT", "FILEID"}
@@ -209,7 +209,7 @@ Public Class watchfolder
                     Dim v As String = row(field).ToString.Trim
                     If part = "" Then Return v
                     Dim d As Date
-                    Dim f As String = Query("SELECT FORMAT FROM WATCHFOLDERPROP_MAPPING WHERE WFID = @WFID AND CAPTUREDINDEX = @CAPTUREDINDEX", "WFID", dr("WFID"), "CAPTUREDINDEX", field).Rows.Cast(Of DataRow).Select(Function(x) x(0).ToString).FirstOrDefault
+                    Dim f As String = Query(objDB, "SELECT FORMAT FROM WATCHFOLDERPROP_MAPPING WHERE WFID = @WFID AND CAPTUREDINDEX = @CAPTUREDINDEX", "WFID", dr("WFID"), "CAPTUREDINDEX", field).Rows.Cast(Of DataRow).Select(Function(x) x(0).ToString).FirstOrDefault
                     If Not Date.TryParseExact(v, If(f, ""), Cl_En, Globalization.DateTimeStyles.None, d) AndAlso Not Date.TryParse(v, d) Then Return v
                     Select Case part
                         Case "DD" : Return d.ToString("dd", Cl_En)
@@ -347,19 +347,6 @@ Public Class watchfolder
             pdf.CloseDocument()
             If File.Exists(temp) Then File.Delete(temp)
         End Try
-    End Function
-
-    Private Function Query(ByVal sql As String, ByVal ParamArray nameValues() As Object) As DataTable
-        Dim dt As New DataTable
-        Using cmd As New SqlClient.SqlCommand(sql, objDB.sqlcon)
-            For i As Integer = 0 To nameValues.Length - 1 Step 2
-                cmd.Parameters.AddWithValue("@" & CStr(nameValues(i)), nameValues(i + 1))
-            Next
-            Using da As New SqlClient.SqlDataAdapter(cmd)
-                da.Fill(dt)
-            End Using
-        End Using
-        Return dt
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
