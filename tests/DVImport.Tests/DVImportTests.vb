@@ -35,16 +35,29 @@ Public Class DVImportTests
     ' In the shown import dialog: the destination picked in the repository dialog, then Import.
     Private Shared Sub ImportInto(ByVal f As frmAddFileFolder, ByVal idPath As String, ByVal namePath As String)
         Using b As New Boxes
-            b.On(Of OpenVault.frmOpenvault)(Sub(ov)
-                                                ov.arrIDPath.Add(idPath)
-                                                ov.arrNamePath.Add(namePath)
-                                                ov.DialogResult = DialogResult.OK
-                                            End Sub)
+            b.On(Pick(idPath, namePath))
             Invoke(f, "cmdPath_ButtonClick", f.cmdPath, Nothing)
         End Using
         ' the profile picked in the profile picker
         f.PropProf.ProfileId = "PR0001"
         f.cmdImport.PerformClick()
+    End Sub
+
+    ' The repository dialog's choice of one place, idPath (namePath), as a user picks it.
+    Private Shared Function Pick(ByVal idPath As String, ByVal namePath As String) As Action(Of OpenVault.frmOpenvault)
+        Return Sub(ov)
+                   ov.arrIDPath.Add(idPath)
+                   ov.arrNamePath.Add(namePath)
+                   ov.DialogResult = DialogResult.OK
+               End Sub
+    End Function
+
+    ' The file a sent to the Invoices folder through the import dialog (SENDTODVSB), as the add-ins send it.
+    Private Shared Sub SendToInvoices(ByVal a As String)
+        Using bx As New Boxes
+            bx.On(Of frmAddFileFolder)(Sub(f) ImportInto(f, "CB00000001\FD00000001", "Repository\Main\Invoices"))
+            Call New clsIPC().MessageParse("SENDTODVSB?" & a)
+        End Using
     End Sub
 
     Private Shared Function Files(ByVal folderId As String) As String()
@@ -112,10 +125,7 @@ Public Class DVImportTests
     Public Sub ADuplicateNameIsNumberedAndAUserWithoutRightsIsRefused()
         Dim a As String = NewFile("report.txt", "v1")
         For i As Integer = 1 To 2
-            Using bx As New Boxes
-                bx.On(Of frmAddFileFolder)(Sub(f) ImportInto(f, "CB00000001\FD00000001", "Repository\Main\Invoices"))
-                Call New clsIPC().MessageParse("SENDTODVSB?" & a)
-            End Using
+            SendToInvoices(a)
         Next
         Assert.Equal({"report (1).txt", "report.txt"}, Files("FD00000001"))
         SqlServerFixture.Scalar("DELETE FROM CONTAINER")
@@ -174,18 +184,11 @@ Public Class DVImportTests
     <Fact>
     Public Sub AdvfDownloadsThePickedDocumentAndRepliesWithItsPath()
         Dim a As String = NewFile("terms.txt", "terms of sale")
-        Using bx As New Boxes
-            bx.On(Of frmAddFileFolder)(Sub(f) ImportInto(f, "CB00000001\FD00000001", "Repository\Main\Invoices"))
-            Call New clsIPC().MessageParse("SENDTODVSB?" & a)
-        End Using
+        SendToInvoices(a)
         Dim id As String = CStr(SqlServerFixture.Scalar("SELECT FILEID FROM CONTAINER WHERE FILENAME='terms.txt'"))
         Dim ipc As New clsIPC
         Using bx As New Boxes
-            bx.On(Of OpenVault.frmOpenvault)(Sub(ov)
-                                                 ov.arrIDPath.Add("CB00000001\FD00000001\" & id)
-                                                 ov.arrNamePath.Add("Repository\Main\Invoices\terms.txt")
-                                                 ov.DialogResult = DialogResult.OK
-                                             End Sub)
+            bx.On(Pick("CB00000001\FD00000001\" & id, "Repository\Main\Invoices\terms.txt"))
             ipc.MessageParse("ADVF?View File Path?16.0?MELRANEX_TO_EXCEL")
         End Using
         Dim reply() As String = ipc.ReturnMessageIPC.Split("|"c)
@@ -199,19 +202,12 @@ Public Class DVImportTests
     <Fact>
     Public Sub CheckOutCheckInAndUndoCheckOutThroughIpc()
         Dim a As String = NewFile("contract.txt", "draft 1")
-        Using bx As New Boxes
-            bx.On(Of frmAddFileFolder)(Sub(f) ImportInto(f, "CB00000001\FD00000001", "Repository\Main\Invoices"))
-            Call New clsIPC().MessageParse("SENDTODVSB?" & a)
-        End Using
+        SendToInvoices(a)
         Dim id As String = CStr(SqlServerFixture.Scalar("SELECT FILEID FROM CONTAINER WHERE FILENAME='contract.txt'"))
         Dim ipc As New clsIPC
         Dim CheckOut = Sub()
                            Using bx As New Boxes
-                               bx.On(Of OpenVault.frmOpenvault)(Sub(ov)
-                                                                    ov.arrIDPath.Add("CB00000001\FD00000001\" & id)
-                                                                    ov.arrNamePath.Add("Repository\Main\Invoices\contract.txt")
-                                                                    ov.DialogResult = DialogResult.OK
-                                                                End Sub)
+                               bx.On(Pick("CB00000001\FD00000001\" & id, "Repository\Main\Invoices\contract.txt"))
                                ipc.MessageParse("ADCO?Check out File Path?16.0?" & a & "?" & a & "?MELRANEX_TO_WORD")
                            End Using
                        End Sub
@@ -241,10 +237,7 @@ Public Class DVImportTests
     <Fact>
     Public Sub ThePreviewersSaveCopyToMelranexFilesACopy()
         Dim a As String = NewFile("offer.txt", "offer text")
-        Using bx As New Boxes
-            bx.On(Of frmAddFileFolder)(Sub(f) ImportInto(f, "CB00000001\FD00000001", "Repository\Main\Invoices"))
-            Call New clsIPC().MessageParse("SENDTODVSB?" & a)
-        End Using
+        SendToInvoices(a)
         Dim id As String = CStr(SqlServerFixture.Scalar("SELECT FILEID FROM CONTAINER WHERE FILENAME='offer.txt'"))
         Dim host As New Form
         Dim viewer As New valvoTix.valvoTix
