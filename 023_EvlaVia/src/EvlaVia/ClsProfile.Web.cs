@@ -11,18 +11,6 @@ namespace EvlaVia
 {
     public partial class ClsProfile
     {
-        static DataTable Query(string sql, params object[] values)
-        {
-            var dt = new DataTable();
-            using (var con = new SqlConnection(Common.GetConnStr()))
-            using (var da = new SqlDataAdapter(sql, con))
-            {
-                for (int i = 0; i < values.Length; i++) da.SelectCommand.Parameters.AddWithValue("@p" + i, values[i] ?? DBNull.Value);
-                da.Fill(dt);
-            }
-            return dt;
-        }
-
         /// <summary>A date written yyyy-MM-dd... (the start of an ISO date); DateTime.MinValue when it is none.</summary>
         public DateTime ConvertISODate(string str)
         {
@@ -57,7 +45,7 @@ namespace EvlaVia
         /// <summary>The values a list property offers (PROPERTYVALUE), as text P1 and value P2.</summary>
         public DataTable getdynamivpropvals(string propertyId)
         {
-            return Query("SELECT PROPERTYVALUE AS P1, PROPERTYVALUE AS P2 FROM PROPERTYVALUE WHERE PROPERTYID = @p0 ORDER BY PID", propertyId);
+            return Common.Query("SELECT PROPERTYVALUE AS P1, PROPERTYVALUE AS P2 FROM PROPERTYVALUE WHERE PROPERTYID = @p0 ORDER BY PID", propertyId);
         }
 
         /// <summary>The users and/or groups a user/group property offers (its DYNAMIC_TAGS name U and/or G; none: both),
@@ -68,8 +56,8 @@ namespace EvlaVia
             bool users = tags == "" || tags.Contains("U"), groups = tags == "" || tags.Contains("G");
             var dt = new DataTable();
             dt.Columns.Add("NAME"); dt.Columns.Add("ID");
-            if (users) foreach (DataRow r in Query("SELECT USERNAME, USERID FROM USERMASTER WHERE ISNULL(DELFLAG, 'N') <> 'Y' ORDER BY USERNAME").Rows) dt.Rows.Add(r[0], r[1]);
-            if (groups) foreach (DataRow r in Query("SELECT GROUPNAME, GROUPID FROM GROUPMASTER ORDER BY GROUPNAME").Rows) dt.Rows.Add(r[0], r[1]);
+            if (users) foreach (DataRow r in Common.Query("SELECT USERNAME, USERID FROM USERMASTER WHERE ISNULL(DELFLAG, 'N') <> 'Y' ORDER BY USERNAME").Rows) dt.Rows.Add(r[0], r[1]);
+            if (groups) foreach (DataRow r in Common.Query("SELECT GROUPNAME, GROUPID FROM GROUPMASTER ORDER BY GROUPNAME").Rows) dt.Rows.Add(r[0], r[1]);
             return dt;
         }
 
@@ -78,10 +66,10 @@ namespace EvlaVia
         public DataSet getExternalProps(string propertyId)
         {
             var ds = new DataSet();
-            DataRow ext = Query("SELECT QUERY, DSNNAME, PROPERTYIDS FROM EXT_PROFILE_DETAIL").Rows.Cast<DataRow>()
+            DataRow ext = Common.Query("SELECT QUERY, DSNNAME, PROPERTYIDS FROM EXT_PROFILE_DETAIL").Rows.Cast<DataRow>()
                 .FirstOrDefault(r => r["PROPERTYIDS"].ToString().Split(',').Select(s => s.Trim()).Contains(propertyId));
             DataTable dt = ext == null || ext["DSNNAME"].ToString().Trim() != "" || ext["QUERY"].ToString().Trim() == ""
-                ? new DataTable() : Query(ext["QUERY"].ToString());
+                ? new DataTable() : Common.Query(ext["QUERY"].ToString());
             if (dt.Columns.Count == 0) dt.Columns.Add("VALUE");
             dt.TableName = propertyId;
             ds.Tables.Add(dt);
@@ -112,7 +100,7 @@ namespace EvlaVia
         /// (a new cabinet's list, as NewCabinet reads it).</summary>
         public DataTable Fill_Profile(bool blnAll)
         {
-            return Query("SELECT PROFILEID, PROFILENAME, ISNULL(PROFILEDESC, '') AS PROFILEDESC, ISLIVE, CAST(@p0 AS BIT) AS [ADD], " +
+            return Common.Query("SELECT PROFILEID, PROFILENAME, ISNULL(PROFILEDESC, '') AS PROFILEDESC, ISLIVE, CAST(@p0 AS BIT) AS [ADD], " +
                 "CAST(0 AS BIT) AS DEFAULTPROFILE FROM PROFILE ORDER BY PROFILENAME", blnAll);
         }
 
@@ -133,11 +121,11 @@ namespace EvlaVia
         /// <summary>The profile templates (TEMPLATEMASTER of type PR), or one of them.</summary>
         public DataTable Fill_ProfileTemplate()
         {
-            return Query("SELECT TEMPLATEID, TEMPNAME, TEMPDESC AS DESCRIPTION FROM TEMPLATEMASTER WHERE TEMPTYPE = 'PR' ORDER BY TEMPNAME");
+            return Common.Query("SELECT TEMPLATEID, TEMPNAME, TEMPDESC AS DESCRIPTION FROM TEMPLATEMASTER WHERE TEMPTYPE = 'PR' ORDER BY TEMPNAME");
         }
         public DataTable Fill_ProfileTemplate(string templateId, bool blnDetail)
         {
-            return Query("SELECT TEMPLATEID, TEMPNAME, TEMPDESC AS DESCRIPTION FROM TEMPLATEMASTER WHERE TEMPTYPE = 'PR' AND TEMPLATEID = @p0", templateId);
+            return Common.Query("SELECT TEMPLATEID, TEMPNAME, TEMPDESC AS DESCRIPTION FROM TEMPLATEMASTER WHERE TEMPTYPE = 'PR' AND TEMPLATEID = @p0", templateId);
         }
 
         /// <summary>The indexes of profile PROFILEID (rows as BlankProfilePropertiesTable gives them, each with its
@@ -148,7 +136,7 @@ namespace EvlaVia
         public DataTable[] GetProfilePropertiesDBValues(string PROFILEID, string ParentID = "", bool blnFolder = false)
         {
             DataTable props = BlankProfilePropertiesTable();
-            DataTable rows = Query("SELECT PP.PROFILEID, P.PROPERTYNAME, P.PROPERTYDESC, P.PROPERTYID, PP.DEFAULTVALUE, P.DATATYPE, PP.REQUIREDFIELD, " +
+            DataTable rows = Common.Query("SELECT PP.PROFILEID, P.PROPERTYNAME, P.PROPERTYDESC, P.PROPERTYID, PP.DEFAULTVALUE, P.DATATYPE, PP.REQUIREDFIELD, " +
                 "PF.ISEXTERNAL, PF.ISLIVE, P.UNIQUEVAL, P.MASKID, P.DYNAMIC_TAGS, P.LOCKED, P.INHERITED, P.PROPERTYFLAG " +
                 "FROM PROFILEPROPERTIES PP INNER JOIN PROPERTIES P ON P.PROPERTYID = PP.PROPERTYID INNER JOIN PROFILE PF ON PF.PROFILEID = PP.PROFILEID " +
                 "WHERE PP.PROFILEID = @p0 ORDER BY PP.ORDERNO, PP.SEQUENCE", PROFILEID);
@@ -157,12 +145,12 @@ namespace EvlaVia
                 props.Rows.Add(r["PROFILEID"], r["PROPERTYNAME"], r["PROPERTYDESC"], r["PROPERTYID"], r["DEFAULTVALUE"], r["DATATYPE"],
                     Convert.ToBoolean(r["REQUIREDFIELD"]).ToString(), r["DEFAULTVALUE"], key++, r["ISEXTERNAL"], r["ISLIVE"], false, r["UNIQUEVAL"],
                     r["MASKID"], null, null, null, null, r["DYNAMIC_TAGS"], r["LOCKED"], r["INHERITED"], r["PROPERTYFLAG"]);
-            DataTable values = Query("SELECT ISNULL(V.PID, 0) AS PID, V.PROPERTYID, V.PROPERTYVALUE FROM PROPERTYVALUE V " +
+            DataTable values = Common.Query("SELECT ISNULL(V.PID, 0) AS PID, V.PROPERTYID, V.PROPERTYVALUE FROM PROPERTYVALUE V " +
                 "INNER JOIN PROFILEPROPERTIES PP ON PP.PROPERTYID = V.PROPERTYID WHERE PP.PROFILEID = @p0 ORDER BY V.PID", PROFILEID);
-            DataTable map = Query("SELECT MAPID, PROFILEID, MAPPEDTO, FORMAT, LOCKED, FORMATNAME FROM PROFILEPROPMAPPING WHERE PROFILEID = @p0", PROFILEID);
+            DataTable map = Common.Query("SELECT MAPID, PROFILEID, MAPPEDTO, FORMAT, LOCKED, FORMATNAME FROM PROFILEPROPMAPPING WHERE PROFILEID = @p0", PROFILEID);
             map.TableName = "dtProfPropMap";
             DataTable external = rows.Rows.Count > 0 && Convert.ToBoolean(rows.Rows[0]["ISEXTERNAL"])
-                ? Query("SELECT ID, PROFILEID, PROPERTYIDS, DEPENDENTON, QUERY, LOOKUP, DSNNAME, INDEXRELATION FROM EXT_PROFILE_DETAIL WHERE PROFILEID = @p0", PROFILEID) : null;
+                ? Common.Query("SELECT ID, PROFILEID, PROPERTYIDS, DEPENDENTON, QUERY, LOOKUP, DSNNAME, INDEXRELATION FROM EXT_PROFILE_DETAIL WHERE PROFILEID = @p0", PROFILEID) : null;
             return new[] { props, values, external, new DataTable(), map };
         }
 
@@ -171,7 +159,7 @@ namespace EvlaVia
         public DataTable[] GetFileFolderProfilePropertiesDBValues(string FileFolderID)
         {
             DataTable[] dt = GetProfilePropertiesDBValues(GetFileFolderProfileID(FileFolderID));
-            DataTable own = Query("SELECT PROPERTYID, PROPERTYVALUE FROM " + (FileFolderID.StartsWith("FD") ? "FOLDERPROPERTIES WHERE FOLDERID" : "FILEPROPERTIES WHERE FILEID") + " = @p0", FileFolderID);
+            DataTable own = Common.Query("SELECT PROPERTYID, PROPERTYVALUE FROM " + (FileFolderID.StartsWith("FD") ? "FOLDERPROPERTIES WHERE FOLDERID" : "FILEPROPERTIES WHERE FILEID") + " = @p0", FileFolderID);
             foreach (DataRow r in dt[0].Rows)
             {
                 DataRow[] v = own.Select("PROPERTYID = '" + r["PROPERTYID"].ToString().Replace("'", "''") + "'");

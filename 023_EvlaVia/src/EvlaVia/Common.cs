@@ -654,5 +654,8 @@ namespace EvlaVia
             DevExpress.Web.Office.DocumentManager.CloseDocument(Convert.ToString(session["PREVFILEID"]));
         }
         #endregion
+
+        /// <summary>A SELECT with parameters @p0, @p1 ... on a connection of its own (the pages' and classes' queries).</summary>
+        internal static DataTable Query(string sql, params object[] values) { using (var db = Open()) return Table(db, sql, values); }
     }
 }

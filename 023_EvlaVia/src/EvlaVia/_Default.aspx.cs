@@ -28,31 +28,19 @@ namespace EvlaVia
                 Common.LogOut();
         }
 
-        static DataTable Query(string sql, params object[] values)
-        {
-            var dt = new DataTable();
-            using (var con = new SqlConnection(Common.GetConnStr()))
-            using (var da = new SqlDataAdapter(sql, con))
-            {
-                for (int i = 0; i < values.Length; i++) da.SelectCommand.Parameters.AddWithValue("@p" + i, values[i] ?? DBNull.Value);
-                da.Fill(dt);
-            }
-            return dt;
-        }
-
         protected void btnLogin_Click(object sender, EventArgs e)
         {
             try
             {
                 string userName = (txtUserName.Text ?? "").Trim();
-                DataTable dt = Query("SELECT USERID, USERNAME, FULLNAME, EMAIL, USERDESC, AUTHENTICATION, READONLYUSER, ACTIVE, ALLOWWEBACCESS, PASSWARD, FAILEDLOGINATTEMPTS, TWOFACODE FROM USERMASTER WHERE USERNAME = @p0", userName);
+                DataTable dt = Common.Query("SELECT USERID, USERNAME, FULLNAME, EMAIL, USERDESC, AUTHENTICATION, READONLYUSER, ACTIVE, ALLOWWEBACCESS, PASSWARD, FAILEDLOGINATTEMPTS, TWOFACODE FROM USERMASTER WHERE USERNAME = @p0", userName);
                 // an external user (039's EXTERNALUSER, password stored alike) opens External.aspx, the folders shared with him
                 bool external = dt.Rows.Count == 0;
-                if (external) dt = Query("SELECT USERID, USERNAME, FULLNAME, EMAIL, USERDESC, 0 AS AUTHENTICATION, 0 AS READONLYUSER, ACTIVE, NULL AS ALLOWWEBACCESS, PASSWARD, 0 AS FAILEDLOGINATTEMPTS, NULL AS TWOFACODE FROM EXTERNALUSER WHERE USERNAME = @p0 AND DELFLAG = '1'", userName);
+                if (external) dt = Common.Query("SELECT USERID, USERNAME, FULLNAME, EMAIL, USERDESC, 0 AS AUTHENTICATION, 0 AS READONLYUSER, ACTIVE, NULL AS ALLOWWEBACCESS, PASSWARD, 0 AS FAILEDLOGINATTEMPTS, NULL AS TWOFACODE FROM EXTERNALUSER WHERE USERNAME = @p0 AND DELFLAG = '1'", userName);
                 if (dt.Rows.Count == 0) { lblMessage.Text = Common.GetMessage("A4"); return; }
                 DataRow user = dt.Rows[0];
                 int allowed = 0;
-                DataTable attempts = Query("SELECT TAGVAL, TAGPARAM FROM SERVERSETTINGS WHERE TAGNAME = 'LOGINATTEMPTSCOUNT'");
+                DataTable attempts = Common.Query("SELECT TAGVAL, TAGPARAM FROM SERVERSETTINGS WHERE TAGNAME = 'LOGINATTEMPTSCOUNT'");
                 if (attempts.Rows.Count > 0 && string.Equals(Convert.ToString(attempts.Rows[0]["TAGPARAM"]), "True", StringComparison.OrdinalIgnoreCase))
                     allowed = Convert.ToInt32(attempts.Rows[0]["TAGVAL"]);
                 if (!Convert.ToBoolean(user["ACTIVE"])) { lblMessage.Text = Common.GetMessage(allowed > 0 && Convert.ToInt32(user["FAILEDLOGINATTEMPTS"]) >= allowed ? "A465" : "A4"); return; }
@@ -89,7 +77,7 @@ namespace EvlaVia
                     con.Open();
                     cmd.ExecuteNonQuery();
                 }
-                DataTable twoFA = Query("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME = '2FA_ENABLE'");
+                DataTable twoFA = Common.Query("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME = '2FA_ENABLE'");
                 bool twoFactor = twoFA.Rows.Count > 0 && string.Equals(Convert.ToString(twoFA.Rows[0]["TAGVAL"]), "TRUE", StringComparison.OrdinalIgnoreCase);
                 Response.Redirect(twoFactor ? "TwoFAVerify.aspx" : "Main.aspx", false);
                 Context.ApplicationInstance.CompleteRequest();

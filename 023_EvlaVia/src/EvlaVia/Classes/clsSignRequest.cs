@@ -42,18 +42,6 @@ namespace EvlaVia.Classes
             }
         }
 
-        static DataTable Table(string sql, params object[] values)
-        {
-            var dt = new DataTable();
-            using (var con = new SqlConnection(Common.GetConnStr()))
-            using (var da = new SqlDataAdapter(sql, con))
-            {
-                for (int i = 0; i < values.Length; i++) da.SelectCommand.Parameters.AddWithValue("@p" + i, values[i] ?? DBNull.Value);
-                da.Fill(dt);
-            }
-            return dt;
-        }
-
         static int Execute(string sql, params object[] values)
         {
             using (var con = new SqlConnection(Common.GetConnStr()))
@@ -74,24 +62,24 @@ namespace EvlaVia.Classes
         public static DataSet sign_getalldetails(string tokenid)
         {
             var ds = new DataSet();
-            ds.Tables.Add(Table("SELECT M.*, U.FULLNAME FROM SIGNREQUEST_MASTER M LEFT OUTER JOIN USERMASTER U ON U.USERID = M.USERID WHERE M.TOKENID = @p0", tokenid));
-            ds.Tables.Add(Table("SELECT * FROM SIGNREQUEST_RECIPIENTS WHERE TOKENID = @p0 ORDER BY RECP_ORDER", tokenid));
-            ds.Tables.Add(Table("SELECT FILEID, FILENAME FROM SIGNREQUEST_FILEINFO WHERE TOKENID = @p0", tokenid));
+            ds.Tables.Add(Common.Query("SELECT M.*, U.FULLNAME FROM SIGNREQUEST_MASTER M LEFT OUTER JOIN USERMASTER U ON U.USERID = M.USERID WHERE M.TOKENID = @p0", tokenid));
+            ds.Tables.Add(Common.Query("SELECT * FROM SIGNREQUEST_RECIPIENTS WHERE TOKENID = @p0 ORDER BY RECP_ORDER", tokenid));
+            ds.Tables.Add(Common.Query("SELECT FILEID, FILENAME FROM SIGNREQUEST_FILEINFO WHERE TOKENID = @p0", tokenid));
             return ds;
         }
 
         /// <summary>The licensed company's name (SETTING), shown on the signing pages.</summary>
         public static string getlicense()
         {
-            var dt = Table("SELECT COMPANYNAME FROM SETTING");
+            var dt = Common.Query("SELECT COMPANYNAME FROM SETTING");
             return dt.Rows.Count == 0 ? "" : Convert.ToString(dt.Rows[0][0]);
         }
 
         /// <summary>"password required♠expired♠recipient's status♠recipient's order♠request's status".</summary>
         public static string Checkifpswdreqd(string val, string subtokenid)
         {
-            var m = Table("SELECT REQPSWD, EXPIRY, EXPIRYDATE, STATUS FROM SIGNREQUEST_MASTER WHERE TOKENID = @p0", val);
-            var r = Table("SELECT STATUS, RECP_ORDER FROM SIGNREQUEST_RECIPIENTS WHERE TOKENID = @p0 AND SUBTOKENID = @p1", val, subtokenid);
+            var m = Common.Query("SELECT REQPSWD, EXPIRY, EXPIRYDATE, STATUS FROM SIGNREQUEST_MASTER WHERE TOKENID = @p0", val);
+            var r = Common.Query("SELECT STATUS, RECP_ORDER FROM SIGNREQUEST_RECIPIENTS WHERE TOKENID = @p0 AND SUBTOKENID = @p1", val, subtokenid);
             if (m.Rows.Count == 0 || r.Rows.Count == 0) return "False♠True♠♠♠3";
             bool expired = Convert.ToBoolean(m.Rows[0]["EXPIRY"]) && m.Rows[0]["EXPIRYDATE"] != DBNull.Value
                 && Convert.ToDateTime(m.Rows[0]["EXPIRYDATE"]) < DateTime.Now;
@@ -102,7 +90,7 @@ namespace EvlaVia.Classes
         /// noted in the request's history with the signer's device.</summary>
         public static string Checkifpswdvalid(string val, string subtokenid, string device)
         {
-            var m = Table("SELECT REQPSWD, PASSWORD FROM SIGNREQUEST_MASTER WHERE TOKENID = @p0", val);
+            var m = Common.Query("SELECT REQPSWD, PASSWORD FROM SIGNREQUEST_MASTER WHERE TOKENID = @p0", val);
             if (m.Rows.Count == 0) return "♠";
             AddHistory(val, subtokenid, null, "Opened", device);
             string stored = Convert.ToString(m.Rows[0]["PASSWORD"]);
@@ -117,14 +105,14 @@ namespace EvlaVia.Classes
         /// <summary>The recipient's order, "" for an unknown recipient.</summary>
         public static string GetRecp_Order(string tid, string sid)
         {
-            var r = Table("SELECT RECP_ORDER FROM SIGNREQUEST_RECIPIENTS WHERE TOKENID = @p0 AND SUBTOKENID = @p1", tid, sid);
+            var r = Common.Query("SELECT RECP_ORDER FROM SIGNREQUEST_RECIPIENTS WHERE TOKENID = @p0 AND SUBTOKENID = @p1", tid, sid);
             return r.Rows.Count == 0 ? "" : Convert.ToString(r.Rows[0][0]);
         }
 
         /// <summary>The files of the request (FILEID, FILENAME) as JSON.</summary>
         public static string GetDtFiles(string val)
         {
-            return JsonConvert.SerializeObject(Table("SELECT FILEID, FILENAME FROM SIGNREQUEST_FILEINFO WHERE TOKENID = @p0", val));
+            return JsonConvert.SerializeObject(Common.Query("SELECT FILEID, FILENAME FROM SIGNREQUEST_FILEINFO WHERE TOKENID = @p0", val));
         }
 
         /// <summary>The files and this recipient's sign fields (SIGNREQUEST_SIGNINFO) as JSON; the recipient has
@@ -132,8 +120,8 @@ namespace EvlaVia.Classes
         public static string getfilelist(string val, string subtokenid, string device)
         {
             var ds = new DataSet();
-            var files = Table("SELECT FILEID, FILENAME FROM SIGNREQUEST_FILEINFO WHERE TOKENID = @p0", val); files.TableName = "FILES"; ds.Tables.Add(files);
-            var fields = Table("SELECT FILEID, FIELDTYPE, SIGNLOCATION, SIGNSIZE, PAGENUM FROM SIGNREQUEST_SIGNINFO WHERE TOKENID = @p0 AND SUBTOKENID = @p1", val, subtokenid);
+            var files = Common.Query("SELECT FILEID, FILENAME FROM SIGNREQUEST_FILEINFO WHERE TOKENID = @p0", val); files.TableName = "FILES"; ds.Tables.Add(files);
+            var fields = Common.Query("SELECT FILEID, FIELDTYPE, SIGNLOCATION, SIGNSIZE, PAGENUM FROM SIGNREQUEST_SIGNINFO WHERE TOKENID = @p0 AND SUBTOKENID = @p1", val, subtokenid);
             fields.TableName = "FIELDS"; ds.Tables.Add(fields);
             Execute("UPDATE SIGNREQUEST_RECIPIENTS SET STATUS = 2, LASTACTIVITYDATE = GETDATE() WHERE TOKENID = @p0 AND SUBTOKENID = @p1 AND STATUS < 2", val, subtokenid);
             return JsonConvert.SerializeObject(ds);
@@ -143,7 +131,7 @@ namespace EvlaVia.Classes
         /// or EMAIL.</summary>
         public static string GetUserData(string val, string subtokenid)
         {
-            var r = Table("SELECT RECIPIENTNAME, RECIPIENTEMAILID FROM SIGNREQUEST_RECIPIENTS WHERE SUBTOKENID = @p0", subtokenid);
+            var r = Common.Query("SELECT RECIPIENTNAME, RECIPIENTEMAILID FROM SIGNREQUEST_RECIPIENTS WHERE SUBTOKENID = @p0", subtokenid);
             if (r.Rows.Count == 0) return "";
             if (val == "EMAIL") return Convert.ToString(r.Rows[0]["RECIPIENTEMAILID"]);
             string[] names = Convert.ToString(r.Rows[0]["RECIPIENTNAME"]).Split(new[] { ' ' }, StringSplitOptions.RemoveEmptyEntries);
@@ -170,7 +158,7 @@ namespace EvlaVia.Classes
 
         static string SenderOf(string token)
         {
-            var m = Table("SELECT M.USERID FROM SIGNREQUEST_MASTER M LEFT OUTER JOIN SIGNREQUEST_RECIPIENTS R ON R.TOKENID = M.TOKENID WHERE M.TOKENID = @p0 OR R.SUBTOKENID = @p0", token);
+            var m = Common.Query("SELECT M.USERID FROM SIGNREQUEST_MASTER M LEFT OUTER JOIN SIGNREQUEST_RECIPIENTS R ON R.TOKENID = M.TOKENID WHERE M.TOKENID = @p0 OR R.SUBTOKENID = @p0", token);
             return m.Rows.Count == 0 ? "" : Convert.ToString(m.Rows[0][0]);
         }
 
@@ -201,7 +189,7 @@ namespace EvlaVia.Classes
             if (sender == "" || !Main.ExecuteSignature(SID, images, fid, sender, tokenid)) return false;
             Execute("UPDATE SIGNREQUEST_RECIPIENTS SET STATUS = 3, LASTACTIVITYDATE = GETDATE() WHERE TOKENID = @p0 AND SUBTOKENID = @p1", tokenid, subtokenid);
             AddHistory(tokenid, subtokenid, fid, "Signed", device);
-            var next = Table("SELECT TOP 1 SUBTOKENID FROM SIGNREQUEST_RECIPIENTS WHERE TOKENID = @p0 AND STATUS <> 3 ORDER BY RECP_ORDER", tokenid);
+            var next = Common.Query("SELECT TOP 1 SUBTOKENID FROM SIGNREQUEST_RECIPIENTS WHERE TOKENID = @p0 AND STATUS <> 3 ORDER BY RECP_ORDER", tokenid);
             if (next.Rows.Count == 0)
                 Execute("UPDATE SIGNREQUEST_MASTER SET STATUS = 2, LASTACTIVITYDATE = GETDATE() WHERE TOKENID = @p0", tokenid);
             else
@@ -241,7 +229,7 @@ namespace EvlaVia.Classes
                     {
                         TokenID = tokenid, Recp_Order = i.ToString(), RecipientName = r[0].Trim(),
                         RecipientEmailID = r.Length > 1 ? r[1].Trim() : "", status = i == 0 ? "1" : "0",
-                        SubTokenID = Convert.ToString(Table("SELECT DBO.SHARE_GETTOKENID()").Rows[0][0])
+                        SubTokenID = Convert.ToString(Common.Query("SELECT DBO.SHARE_GETTOKENID()").Rows[0][0])
                     };
                 }
                 master.SignRecipient = recipients;
