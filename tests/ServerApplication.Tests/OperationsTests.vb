@@ -10,7 +10,6 @@ Imports Server_Application
 Public Class OperationsTests
     Private Const ServerKey As String = "Software\Melranex\DVSB\Server"
     Private ReadOnly fx As SqlServerFixture
-    Private Shared ReadOnly MainModule As Type = GetType(frmServer).Assembly.GetType("Server_Application.MainModule")
 
     Public Sub New(fx As SqlServerFixture)
         Me.fx = fx
@@ -27,15 +26,6 @@ Public Class OperationsTests
             fx.SetRegistry(Registry.LocalMachine, ServerKey, v(0), v(1))
         Next
     End Sub
-
-    Private Shared Property M(ByVal name As String) As Object
-        Get
-            Return MainModule.GetField(name).GetValue(Nothing)
-        End Get
-        Set(value As Object)
-            MainModule.GetField(name).SetValue(Nothing, value)
-        End Set
-    End Property
 
     Private Shared Sub Exec(ByVal sql As String, ParamArray values As Object())
         Using c As New SqlConnection(SqlServerFixture.ConnectionString)

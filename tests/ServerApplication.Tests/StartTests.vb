@@ -10,22 +10,12 @@ Imports Server_Application
 Public Class StartTests
     Private Const ServerKey As String = "Software\Melranex\DVSB\Server"
     Private ReadOnly fx As SqlServerFixture
-    Private Shared ReadOnly MainModule As Type = GetType(frmServer).Assembly.GetType("Server_Application.MainModule")
 
     Public Sub New(fx As SqlServerFixture)
         Me.fx = fx
         M("connectionString") = SqlServerFixture.ConnectionString
         M("objDB") = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
     End Sub
-
-    Private Shared Property M(ByVal name As String) As Object
-        Get
-            Return MainModule.GetField(name).GetValue(Nothing)
-        End Get
-        Set(value As Object)
-            MainModule.GetField(name).SetValue(Nothing, value)
-        End Set
-    End Property
 
     Private Shared Function [Call](ByVal name As String) As Object
         Return MainModule.GetMethod(name, BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
