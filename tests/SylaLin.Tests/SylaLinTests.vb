@@ -30,12 +30,27 @@ End Class
 ''' <summary>The scanning station (SylaLin.exe) from its start.</summary>
 <Collection("db")>
 Public Class SylaLinTests
+    Private Shared ReadOnly nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+
     ' The client's stored password is decrypted through the placeholder key, which gives no connection of its own:
-    ' the test hands the session the connection the registry names, as 009's tests do.
-    <Fact>
-    Public Sub TheStartOpensTheScannerWindowWithTheRepositoryInItsFilingTree()
+    ' each test hands the session the connection the registry names, as 009's tests do.
+    Public Sub New()
         DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
         JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
+    End Sub
+
+    ' In the scanner window: the profile PF0001 chosen and Scan pressed, then ticks of 100 ms for the pages to come in.
+    Private Shared Sub Scan(ByVal f As frmgdpict_scanner, ByVal ticks As Integer)
+        Dim prof = CType(GetType(frmgdpict_scanner).GetProperty("PropProfSim", nf).GetValue(f), ProfileProperty.ProfileProperty)
+        CType(GetType(ProfileProperty.ProfileProperty).GetProperty("lkpProfile", nf).GetValue(prof), DevExpress.XtraEditors.LookUpEdit).EditValue = "PF0001"
+        CType(GetType(frmgdpict_scanner).GetProperty("btnScan", nf).GetValue(f), DevExpress.XtraEditors.SimpleButton).PerformClick()
+        For i As Integer = 1 To ticks
+            Application.DoEvents()
+            Threading.Thread.Sleep(100)
+        Next
+    End Sub
+    <Fact>
+    Public Sub TheStartOpensTheScannerWindowWithTheRepositoryInItsFilingTree()
         Dim shown As Boolean = False, drawers As New List(Of String)
         Using b As New Boxes
             b.On(Of frmgdpict_scanner)(Sub(f)
@@ -77,21 +92,12 @@ Public Class SylaLinTests
     <Fact>
     Public Sub TheImageToolsEditTheSelectedPage()
         ScannerFolder(3)
-        DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
-        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
-        Dim nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
         Dim before As String = Nothing, negated As String = Nothing, colours As New List(Of String), thumbCyan As Boolean, docs As New List(Of String)
         Using b As New Boxes
             b.On(Of frmdialogscan)(Sub(d) CType(GetType(frmdialogscan).GetProperty("btnScanMore", nf).GetValue(d), DevExpress.XtraEditors.SimpleButton).PerformClick())
             b.On(Of frmgdpict_scanner)(Sub(f)
                                            Dim item = Function(n As String) CType(GetType(frmgdpict_scanner).GetProperty(n, nf).GetValue(f), DevExpress.XtraBars.BarItem)
-                                           Dim prof = CType(GetType(frmgdpict_scanner).GetProperty("PropProfSim", nf).GetValue(f), ProfileProperty.ProfileProperty)
-                                           CType(GetType(ProfileProperty.ProfileProperty).GetProperty("lkpProfile", nf).GetValue(prof), DevExpress.XtraEditors.LookUpEdit).EditValue = "PF0001"
-                                           CType(GetType(frmgdpict_scanner).GetProperty("btnScan", nf).GetValue(f), DevExpress.XtraEditors.SimpleButton).PerformClick()
-                                           For i As Integer = 1 To 30
-                                               Application.DoEvents()
-                                               Threading.Thread.Sleep(100)
-                                           Next
+                                           Scan(f, 30)
                                            Dim page As DataRow = CType(GetType(frmgdpict_scanner).GetProperty("dsscan", nf).GetValue(f), DataSet).Tables("CHILD").Rows(0)
                                            before = CStr(page("FILENAME"))
                                            ' the user ticks the page in the thumbnails
@@ -140,10 +146,7 @@ Public Class SylaLinTests
     <Fact>
     Public Sub AScanOfThreePagesSplitsAtTheBlankPageIntoTwoDocumentsThatAreImported()
         ScannerFolder(3)
-        DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
-        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
         Dim pages As String = Nothing, left As Integer = -1, again As Boolean
-        Dim nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
         Using b As New Boxes
             ' after each sheet the station asks what next: scan more, until the folder is used up
             b.On(Of frmdialogscan)(Sub(d)
@@ -154,14 +157,8 @@ Public Class SylaLinTests
                                            Dim tree = CType(GetType(frmgdpict_scanner).GetProperty("trvLocation", nf).GetValue(f), DevExpress.XtraTreeList.TreeList)
                                            tree.Nodes(0).Nodes(0).Expanded = True
                                            tree.FocusedNode = tree.Nodes(0).Nodes(0).Nodes(0)
-                                           Dim prof = CType(GetType(frmgdpict_scanner).GetProperty("PropProfSim", nf).GetValue(f), ProfileProperty.ProfileProperty)
-                                           CType(GetType(ProfileProperty.ProfileProperty).GetProperty("lkpProfile", nf).GetValue(prof), DevExpress.XtraEditors.LookUpEdit).EditValue = "PF0001"
-                                           CType(GetType(frmgdpict_scanner).GetProperty("btnScan", nf).GetValue(f), DevExpress.XtraEditors.SimpleButton).PerformClick()
                                            ' the pages are finished by the post-scan thread, which hands them to the window
-                                           For i As Integer = 1 To 50
-                                               Application.DoEvents()
-                                               Threading.Thread.Sleep(100)
-                                           Next
+                                           Scan(f, 50)
                                            Dim ds = CType(GetType(frmgdpict_scanner).GetProperty("dsscan", nf).GetValue(f), DataSet)
                                            pages = String.Join(",", ds.Tables("MASTER").Rows.Cast(Of DataRow).Select(Function(r) ds.Tables("CHILD").Select("DOCID=" & CStr(r("DOCID"))).Length))
                                            ' the file name box holds a name (the documents keep the names the scan gave them)
@@ -192,21 +189,12 @@ Public Class SylaLinTests
     <Fact>
     Public Sub TheDeleteCommandsTakeTheTickedPageAndTheSelectedDocumentOutOfTheBatch()
         ScannerFolder(4)
-        DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
-        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
-        Dim nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
         Dim steps As New List(Of String), messages As List(Of String), shown As Integer
         Using b As New Boxes
             b.On(Of frmdialogscan)(Sub(d) CType(GetType(frmdialogscan).GetProperty("btnScanMore", nf).GetValue(d), DevExpress.XtraEditors.SimpleButton).PerformClick())
             b.On(Of frmgdpict_scanner)(Sub(f)
                                            Dim item = Function(n As String) CType(GetType(frmgdpict_scanner).GetProperty(n, nf).GetValue(f), DevExpress.XtraBars.BarItem)
-                                           Dim prof = CType(GetType(frmgdpict_scanner).GetProperty("PropProfSim", nf).GetValue(f), ProfileProperty.ProfileProperty)
-                                           CType(GetType(ProfileProperty.ProfileProperty).GetProperty("lkpProfile", nf).GetValue(prof), DevExpress.XtraEditors.LookUpEdit).EditValue = "PF0001"
-                                           CType(GetType(frmgdpict_scanner).GetProperty("btnScan", nf).GetValue(f), DevExpress.XtraEditors.SimpleButton).PerformClick()
-                                           For i As Integer = 1 To 50
-                                               Application.DoEvents()
-                                               Threading.Thread.Sleep(100)
-                                           Next
+                                           Scan(f, 50)
                                            Dim ds = CType(GetType(frmgdpict_scanner).GetProperty("dsscan", nf).GetValue(f), DataSet)
                                            Dim viewer = CType(GetType(frmgdpict_scanner).GetProperty("sylaLin", nf).GetValue(f), DVImageViewer.DVViewer)
                                            Dim gallery = CType(GetType(DVImageViewer.DVViewer).GetProperty("mainGallery", nf).GetValue(viewer), DevExpress.XtraBars.Ribbon.GalleryControl).Gallery
@@ -236,9 +224,6 @@ Public Class SylaLinTests
     ' shown again, as saved, when the dialog is opened anew.
     <Fact>
     Public Sub AScanJobIsSavedAndLoadedThroughTheScanJobDialog()
-        DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
-        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
-        Dim nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
         Dim opened As Integer = 0, shown As String = Nothing
         Dim c = Function(f As Form, n As String) CType(f.GetType().GetProperty(n, nf).GetValue(f), Control)
         Using b As New Boxes
@@ -278,9 +263,6 @@ Public Class SylaLinTests
     ' tesseract data when missing), and releases the language pressed before.
     <Fact>
     Public Sub TheOcrMenuTakesTheLanguagePressed()
-        DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
-        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
-        Dim nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
         Dim taken As New List(Of String)
         Using b As New Boxes(DialogResult.Yes)
             b.On(Of frmgdpict_scanner)(Sub(f)
