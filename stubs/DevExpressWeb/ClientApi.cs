@@ -130,6 +130,7 @@ namespace DevExpress.Web
       var e = o.GetMainElement(); if (!e) return;
       var ev = o.c.events;
       if (!o.c.enabled) o.SetEnabled(false);   // ClientEnabled = false
+      if (e.tagName == 'SELECT' && !e.multiple && e.size < 2 && !e.querySelector('option[selected]')) e.selectedIndex = -1;   // a list with no value set has none chosen (the browser's first option is none)
       if (/Grid/.test(o.c.kind)) e.addEventListener('click', function (x) { var r = x.target.closest('tr[data-key]'); if (!r) return; var i = o.rows().indexOf(r); o.SetFocusedRowIndex(i); o.raise('FocusedRowChanged'); o.raise('RowClick', { visibleIndex: i }); }, true);   // before the row's own post-back, which carries it
       ['ValueChanged', 'TextChanged', 'CheckedChanged', 'SelectedIndexChanged'].forEach(function (n) { if (ev[n]) e.addEventListener('change', function () { o.raise(n, { processOnServer: false }); }); });
       // a button's Click runs in the page's global scope (its inline onclick would see the form's fields under the controls' names)

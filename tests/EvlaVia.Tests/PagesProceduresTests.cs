@@ -36,6 +36,8 @@ namespace EvlaVia.Tests
             string page = Post(http, "Flag.aspx", form, new Dictionary<string, string> { { "__EVENTARGUMENT", "Save" }, { "txtName", "Urgent" }, { "cmbFlag", "3" }, { "hdnstrRecMode", "Save" } });
             Assert.Matches("<td[^>]*>Urgent</td>", page);
             Assert.Equal(3, System.Convert.ToInt32(Sql("SELECT FLAGIMAGEID FROM FLAGMASTER WHERE FLGNAME = 'Urgent'")));
+            // the status editor (FlagEntry) refuses a status without an icon: its list has none chosen until one is picked
+            Assert.Contains("Please choose an icon", Post(http, "FlagEntry.aspx", http.GetStringAsync(site.Url + "FlagEntry.aspx").Result, new Dictionary<string, string> { { "__EVENTARGUMENT", "Save" }, { "txtStatusName", "Waiting" } }));
         }
 
         [Fact]
