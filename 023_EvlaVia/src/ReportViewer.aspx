@@ -8,6 +8,8 @@
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
+  <%-- the page builds its report only on a post-back (the first GET checks the login): post the form back once --%>
+  <% if (!IsPostBack) { %><script>document.addEventListener('DOMContentLoaded', function () { document.forms[0].submit(); });</script><% } %>
   <dxr:ASPxDocumentViewer ID="ASPxDocumentViewer1" runat="server" OnDataBinding="ASPxDocumentViewer1_DataBinding" />
   <dx:ASPxGridView ID="ASPxGridView_report" runat="server" />
   <dx:ASPxGridViewExporter ID="ASPxGridViewExporter1" runat="server" GridViewID="ASPxGridView_report" />

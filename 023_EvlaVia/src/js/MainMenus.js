@@ -38,6 +38,7 @@ function OnMainMenuItemClick(s, e) {
     case 'TIDownload': if (mnuNeed(mnuRowID(), 'a file')) window.open('DownloadFile.aspx?FLID=' + q(mnuRowID()) + '&EVENT=3', '_blank'); break;
     case 'TIDelete': if (mnuNeed(it.id) && confirm('Delete ' + it.name + '?')) __doPostBack('', 'DeleteFileFolderList##' + it.id + '##' + it.grid); break;
     case 'TIRecycleBin': mnuOpen('RecycleBin.aspx', 'Recycle bin'); break;
+    case 'TIEmailSender': mnuOpen('EmailSenderJobList.aspx', 'Email sender'); break;
     case 'TITasks': location.href = 'TaskMain.aspx'; break;
     case 'Properties': if (mnuNeed(it.id)) mnuOpen('PropertyForm.aspx?FID=' + q(it.id), 'Properties'); break;
     case 'Profile': if (mnuNeed(it.id)) mnuOpen('ViewProfile.aspx?FID=' + q(it.id), 'Profile'); break;
@@ -54,6 +55,9 @@ function OnMainMenuItemClick(s, e) {
     case 'Clear Status': if (mnuNeed(it.id)) __doPostBack('', 'ClearStatus##' + it.id); break;
     default:
       if (mnuWorkflowItem(e.item)) break;
+      // the administrator's count and list reports (TIReportCountReport1..5, TIReportListReport1..5): ReportViewer builds
+      // the one named on its post-back; a list report's Param2 (the users, groups, profile or folder it is for) is left empty: all
+      if (/^TIReport(Count|List)Report\d$/.test(n)) { mnuOpen('ReportViewer.aspx?reportName=' + n + (n.indexOf('TIReportList') == 0 ? '&Param2=' : ''), e.item.GetText()); break; }
       // a document status (FLGDV##<flag>##<icon>) set on the item; an e-mail template (mnuEmlTemp,<id>) for the grid's file
       if (n.indexOf('FLGDV##') == 0) { if (mnuNeed(it.id)) __doPostBack('', n + '##' + it.id); break; }
       if (n.indexOf('mnuEmlTemp,') == 0) { if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('EmailTemplates_client.aspx?FFID=' + q(mnuRowID()) + '&FNM=' + q(mnuCell('NAME')) + '&ID=' + q(n.split(',')[1]), 'E-mail'); break; }
