@@ -1,7 +1,4 @@
-using System.Collections.Generic;
 using System.Net;
-using System.Net.Http;
-using System.Text.RegularExpressions;
 using Xunit;
 
 namespace EvlaVia.Tests
@@ -9,41 +6,15 @@ namespace EvlaVia.Tests
     /// <summary>The administrator's count and list reports: ReportViewer opened with the reportName Main's Report count /
     /// Report list items pass, built on the page's post-back.</summary>
     [Collection("site")]
-    public class PagesReportsTests
+    public class PagesReportsTests : SitePage
     {
-        readonly SiteFixture site;
-        readonly HttpClient http;
-        public PagesReportsTests(SiteFixture site)
-        {
-            this.site = site;
-            http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer(), AllowAutoRedirect = false }) { Timeout = System.TimeSpan.FromMinutes(5) };
-            http.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64)");
-        }
-
-        void Sql(string sql)
-        {
-            int port = (int)typeof(SiteFixture).GetField("sqlPort", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(site);
-            using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True"))
-            {
-                c.Open();
-                new System.Data.SqlClient.SqlCommand(sql, c).ExecuteNonQuery();
-            }
-        }
-
-        static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + name + "\" id=\"" + name + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
-
-        string Post(string page, string html, Dictionary<string, string> values)
-        {
-            values["__VIEWSTATE"] = Field(html, "__VIEWSTATE");
-            values["__EVENTTARGET"] = "";
-            return http.PostAsync(site.Url + page, new FormUrlEncodedContent(values)).Result.Content.ReadAsStringAsync().Result;
-        }
+        public PagesReportsTests(SiteFixture site) : base(site, redirect: false) { }
 
         // the page as the menu opens it (ReportViewer.aspx?reportName=...), then posted back as its markup does
         string Report(string query)
         {
             string page = "ReportViewer.aspx?" + query;
-            return WebUtility.HtmlDecode(Post(page, http.GetStringAsync(site.Url + page).Result, new Dictionary<string, string>()));
+            return WebUtility.HtmlDecode(Post(page, Get(page)));
         }
 
         [Fact]
@@ -56,11 +27,8 @@ namespace EvlaVia.Tests
                 "('FL00000861', 'ledger-a.audx', 'Ledger A', 'FD00000861', GETDATE(), GETDATE(), 'UR0861', 5, 1, 0x68, 'N', 1, 'UR0861', 'PF0861'), " +
                 "('FL00000862', 'ledger-b.audx', 'Ledger B', 'FD00000861', GETDATE(), GETDATE(), 'UR0861', 5, 1, 0x68, 'N', 0, NULL, NULL), " +
                 "('FL00000863', 'ledger-c.audx', 'Ledger C', 'FD00000861', GETDATE(), GETDATE(), 'UR0861', 5, 1, 0x68, 'Y', 1, 'UR0861', 'PF0861')");
-            string login = http.GetStringAsync(site.Url + "Default.aspx").Result;
-            Post("Default.aspx", login, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
-
             // the items Main's toolbar holds are the names ReportViewer builds
-            string main = http.GetStringAsync(site.Url + "Main.aspx").Result;
+            string main = LoginToExplorer();
             Assert.Contains("data-item-name=\"TIReportCountReport1\"", main);
             Assert.Contains("data-item-name=\"TIReportListReport5\"", main);
 
