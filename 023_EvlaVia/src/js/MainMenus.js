@@ -39,6 +39,7 @@ function OnMainMenuItemClick(s, e) {
     case 'TIDelete': if (mnuNeed(it.id) && confirm('Delete ' + it.name + '?')) __doPostBack('', 'DeleteFileFolderList##' + it.id + '##' + it.grid); break;
     case 'TIRecycleBin': mnuOpen('RecycleBin.aspx', 'Recycle bin'); break;
     case 'TIEmailSender': mnuOpen('EmailSenderJobList.aspx', 'Email sender'); break;
+    case 'TIEforms': location.href = 'eForms/eFormHome.aspx'; break;
     case 'TITasks': location.href = 'TaskMain.aspx'; break;
     case 'Properties': if (mnuNeed(it.id)) mnuOpen('PropertyForm.aspx?FID=' + q(it.id), 'Properties'); break;
     case 'Profile': if (mnuNeed(it.id)) mnuOpen('ViewProfile.aspx?FID=' + q(it.id), 'Profile'); break;
