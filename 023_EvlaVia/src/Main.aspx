@@ -68,7 +68,7 @@
   <dx:ASPxMenu ID="SharedLinkToolbar" runat="server"><Items><dx:MenuItem Name="TINEWSL" Text="New shared link" /><dx:MenuItem Name="TIEDITSL" Text="Edit" /><dx:MenuItem Name="TIDELETESL" Text="Delete" /><dx:MenuItem Name="TIEXPIRYSL" Text="Expiry" /><dx:MenuItem Name="TIRESENDSL" Text="Resend" /><dx:MenuItem Name="TIREPORTSL" Text="Report" /><dx:MenuItem Name="TINEWRL" Text="New request link" /><dx:MenuItem Name="TINEWSR" Text="New signature request" /><dx:MenuItem Name="TISUMMARYSR" Text="Summary" /><dx:MenuItem Name="TICANCELREQSR" Text="Cancel request" /><dx:MenuItem Name="TISIGNCERT" Text="Signing certificate" /></Items></dx:ASPxMenu>
   <dx:ASPxButton ID="btnShowHideLink" runat="server" />
   <dx:ASPxLabel ID="lblSR" runat="server" />
-  <dx:ASPxComboBox ID="cmbSR" runat="server" />
+  <dx:ASPxComboBox ID="cmbSR" runat="server" SelectedIndex="0"><Items><dx:ListEditItem Text="Last 90 days" Value="90" /><dx:ListEditItem Text="Last 180 days" Value="180" /><dx:ListEditItem Text="All" Value="All" /></Items></dx:ASPxComboBox>
   <dx:ASPxButton ID="btnShowHideSR" runat="server" />
   <asp:UpdatePanel ID="UPMainTabs" runat="server" UpdateMode="Conditional" OnUnload="UPMainTabs_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxGridViewExporter ID="gvExporter" runat="server" />
