@@ -70,6 +70,29 @@ Public Class EmailAlertServiceTests
         Assert.True(CDate(SqlServerFixture.Scalar("SELECT DUEDATE FROM EMAILALERTFREQUENCY WHERE EMAILALERTID='EA00000001'")) > Now)
     End Sub
 
+    ' A folder made with Jane's alert on check-ins (NEWFOLDER, as NewCabinet passes it): a check-in of a document in it
+    ' (ADDAUDITEVENT, as the pages record it) reaches her in the next digest; a check-out, whose flag is off, does not.
+    <Fact>
+    Public Sub AnEventOnAnAlertedFolderIsMailedInItsDigest()
+        Dim folder As String = CStr(SqlServerFixture.Scalar("DECLARE @F CHAR(10) EXEC NEWFOLDER @UID='UR0101', @FNAME=N'Deeds', @FOLDERID=@F OUTPUT, @ALERTFLAG=1, " &
+            "@ALERTNAME=N'Deeds watch', @USEREMAIL=N'jane@corp.example', @ALERTVALUE='00000001000000000000000000000', @FREQTYPE='Daily', @FREQDAY='', @FREQTIME='09:00' SELECT @F"))
+        Dim alertId As String = CStr(SqlServerFixture.Scalar("SELECT EMAILALERTID FROM EMAILALERTSETTINGS WHERE FILEFOLDERID=@p0", folder))
+        Try
+            SqlServerFixture.Scalar("INSERT INTO CONTAINER (FILEID,FILENAME,FOLDERID,FILEDELETEFLAG) VALUES ('FL00000091','deed.pdf',@p0,'N')", folder)
+            SqlServerFixture.Scalar("EXEC ADDAUDITEVENT 'FL00000091','UR0102',9,2,NULL,0 EXEC ADDAUDITEVENT 'FL00000091','UR0102',8,2,'signed copy',0")
+            Using alert As New EmailAlert
+                alert.tmrEmail_TimerCallBack()
+            End Using
+            Assert.True(ArrivedWith("deed.pdf"))
+            Dim mail As String = SqlServerFixture.Mail.Received().First(Function(m) m.Contains("deed.pdf"))
+            Assert.Contains("jane@corp.example", mail)
+            Assert.Contains("Checked in", mail)
+            Assert.DoesNotContain("Checked out", mail)
+        Finally
+            SqlServerFixture.Scalar("EXEC UPDATE_FOLDER_FILE_DRAWER @FFCOLLECTION=@p0, @EMAILALERTID=@p1, @ALERTVALUE=''", folder & ",", alertId)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ImmediateQueueSendsUnderTheSendersName()
         SqlServerFixture.Scalar("INSERT INTO EMAILQUEUEIMMEDIATE (EMAILFROM,EMAILTO,EMAILSUBJECT,EMAILBODY) VALUES ('Jane Doe' + NCHAR(9824) + 'jane@corp.example','bob@corp.example','Please sign','now')")
