@@ -79,6 +79,29 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void ACabinetsWeeklyAlertIsStoredAndShownOnItsPropertyForm()
+        {
+            // the page's alert tab: check-ins mailed weekly on the day chosen in the form's list (posted as its option's value)
+            string form = http.GetStringAsync(site.Url + "NewCabinet.aspx").Result;
+            string wednesday = Regex.Match(form, "<option value=\"([^\"]*)\"[^>]*>\\s*Wednesday").Groups[1].Value;
+            Post("NewCabinet.aspx", form, new Dictionary<string, string> { { "txtCabName", "Deeds" }, { "txtCabDesc", "Deeds" },
+                { "cabinetIcon", "1" }, { "blnAuditSettingCheck", "0" }, { "blnEmailAlertSettingCheck", "1" }, { "txtEmailAlertName", "Deeds watch" },
+                { "txtUserEmail", "admin@example.com" }, { "cbAlertFrequency", "Weekly" }, { "cmbDay", wednesday }, { "teAlert_at", "10:30" },
+                { "chkAlert_CheckIn", "chkAlert_CheckIn" }, { "__EVENTTARGET", "" }, { "__EVENTARGUMENT", "Finish" } });
+            string id = Regex.Match(RootListing(), "data-key=\"(FD\\d{8})\"><a[^>]*>Deeds</a>").Groups[1].Value;
+            Assert.Equal("Weekly|4|1|0", site.Sql("SELECT F.FREQUENCYTYPE + '|' + CONVERT(VARCHAR(5), F.FREQUENCYDAY) + '|' + SUBSTRING(S.ALERTFLG, 8, 1) + '|' + SUBSTRING(S.ALERTFLG, 9, 1) " +
+                "FROM EMAILALERTSETTINGS S INNER JOIN EMAILALERTFREQUENCY F ON F.EMAILALERTID = S.EMAILALERTID WHERE S.FILEFOLDERID = '" + id + "'"));
+
+            // the property form's Alerts tab reads it back (ClsAlert)
+            string url = "PropertyForm.aspx?FID=" + id;
+            string tab = Post(url, http.GetStringAsync(site.Url + url).Result, new Dictionary<string, string> { { "__EVENTARGUMENT", "Alerts" } });
+            Assert.Matches("<input[^>]*name=\"chkAlert_CheckIn\"[^>]*checked", tab);
+            Assert.DoesNotMatch("<input[^>]*name=\"chkAlert_CheckOut\"[^>]*checked", tab);
+            Assert.Matches("<option value=\"4\" selected=\"selected\">\\s*Wednesday", tab);
+            Assert.Matches("<input[^>]*value=\"Deeds watch\"[^>]*name=\"txtEmailAlertName\"", tab);
+        }
+
+        [Fact]
         public void DragAndDropUploadKeepsTheFileForTheImportPage()
         {
             // FileUpload.ashx answers "name|saved path|guid" for each file it keeps in the site's Upload folder
