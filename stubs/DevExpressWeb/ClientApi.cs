@@ -136,7 +136,7 @@ namespace DevExpress.Web
       // a button's Click runs in the page's global scope (its inline onclick would see the form's fields under the controls' names)
       if (ev.Click && /Button/.test(o.c.kind)) e.onclick = function (x) { var a = o.raise('Click', { processOnServer: e.type == 'submit' }); if (!a.processOnServer) x.preventDefault(); };
       else if (ev.Click) e.addEventListener('click', function () { o.raise('Click', { processOnServer: false }); });
-      if (ev.ItemClick) e.addEventListener('click', function (x) { var a = x.target.closest('[data-item-name]'); if (a) { x.preventDefault(); if (a.getAttribute('aria-disabled')) return; o.raise('ItemClick', { item: { name: a.getAttribute('data-item-name'), GetText: function () { return a.textContent; }, parent: a.parentElement.closest('[data-item-name]') && { name: a.parentElement.closest('[data-item-name]').getAttribute('data-item-name') } }, processOnServer: false }); } });
+      if (ev.ItemClick) e.addEventListener('click', function (x) { var a = x.target.closest('[data-item-name]'); if (a) { x.preventDefault(); if (a.getAttribute('aria-disabled')) return; var p = a.parentElement.closest('[data-item-name]'); o.raise('ItemClick', { item: { name: a.getAttribute('data-item-name'), GetText: function () { return a.textContent; }, parent: p && { name: p.getAttribute('data-item-name') } }, processOnServer: false }); } });
     });
     dx.all.forEach(function (o) { o.raise('Init'); });
     dx.all.forEach(function (o) { if (o.c.ended) { o.raise('EndCallback'); o.raise('CallbackComplete', { result: window[o.name + '_result'], parameter: '' }); } });
