@@ -205,7 +205,7 @@ Public Class SignRequestMaster
         Try
             ' The password is stored encrypted. Single quotes are doubled so each value stays
             ' inside its SQL string literal.
-            Dim strsql As String = "UPDATE SIGNREQUEST_MASTER SET REQPSWD=" & IIf(ReqPswd, 1, 0) & " ,PASSWORD='" & EncryptString(Password, "<ENCRYPTION_KEY>").Replace("'", "''") & "'"
+            Dim strsql As String = "UPDATE SIGNREQUEST_MASTER SET REQPSWD=" & IIf(ReqPswd, 1, 0) & " ,PASSWORD='" & EncryptString(Password, "1m22vvv5").Replace("'", "''") & "'"
             ' A new expiry date is written only when Expiry is True and the date is later than
             ' today's date. When Expiry is False, both the flag and the date are cleared.
             If ExpiryDate > Now.Date = True And Expiry = True Then
@@ -463,7 +463,7 @@ Public Class SignRequestMaster
 
             ' The password is stored encrypted. GetAllDetailsSignRequest decrypts it when the
             ' request is loaded.
-            Dim ENCRYPTPWD = EncryptString(Password, "<ENCRYPTION_KEY>")
+            Dim ENCRYPTPWD = EncryptString(Password, "1m22vvv5")
             alParam.Add("PASSWORD")
             alValue.Add(ENCRYPTPWD)
             alType.Add(1)

@@ -82,7 +82,7 @@ Public Class SignRequestTemplate
             If ReqPswd = False Then
                 al_ParamValue.Add(DBNull.Value)
             Else
-                al_ParamValue.Add(EncryptString(Password, "<ENCRYPTION_KEY>"))
+                al_ParamValue.Add(EncryptString(Password, "1m22vvv5"))
             End If
             al_ParamDirection.Add(1)
             al_ParamSqlType.Add(SqlDbType.NVarChar)

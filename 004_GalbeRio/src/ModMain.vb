@@ -651,7 +651,7 @@ Public Module ModMain
     Public Function EncryptString(ByVal plainText As String, Optional ByVal IVval As String = "1m22vvv5") As String
         Try
             Dim encryptedtext() As Byte
-            Dim passphrase As String = "REPLACE_WITH_BASE64_AES_KEY"
+            Dim passphrase As String = "hGyPC+2j6dwecxdnblqSeDv5J6bccy9KKNyB0DL3O3Q="
             Dim cipherText As String = plainText
             Using aes As Security.Cryptography.Aes = Security.Cryptography.Aes.Create()
                 ' Set the key for the AES encryption.
@@ -660,7 +660,7 @@ Public Module ModMain
 
                 ' Set the initialization vector for the AES encryption.
                 If IVval = "1m22vvv5" Then
-                    aes.IV = Convert.FromBase64String("REPLACE_WITH_BASE64_AES_IV")
+                    aes.IV = Convert.FromBase64String("kxKtaDbmMK7+qBZihseIFg==")
                 Else
                     aes.IV = ASCIIEncoding.UTF8.GetBytes(IVval.PadRight(16, "0"))
                 End If
@@ -686,7 +686,7 @@ Public Module ModMain
     End Function
     Public Function DecryptStringWeb(ByVal cipherText As String, Optional ByVal IVval As String = "") As String
         Try
-            Dim passphrase As String = "REPLACE_WITH_BASE64_AES_KEY"
+            Dim passphrase As String = "hGyPC+2j6dwecxdnblqSeDv5J6bccy9KKNyB0DL3O3Q="
             Dim encryptedtext() As Byte = Convert.FromBase64String(cipherText)
             Dim decryptedText As String
             Using aes As Security.Cryptography.Aes = Security.Cryptography.Aes.Create()
@@ -696,7 +696,7 @@ Public Module ModMain
 
                 ' Set the initialization vector for the AES decryption.
                 If IVval = "" Then
-                    aes.IV = Convert.FromBase64String("REPLACE_WITH_BASE64_AES_IV")
+                    aes.IV = Convert.FromBase64String("kxKtaDbmMK7+qBZihseIFg==")
                 Else
                     aes.IV = ASCIIEncoding.UTF8.GetBytes(IVval.PadRight(16, "0"))
                 End If
@@ -722,7 +722,7 @@ Public Module ModMain
     End Function
     Public Function DecryptString(ByVal cipherText As String, Optional ByVal IVval As String = "", Optional ByRef blnDecrypt As Boolean = False) As String
         Try
-            Dim passphrase As String = "REPLACE_WITH_BASE64_AES_KEY"
+            Dim passphrase As String = "hGyPC+2j6dwecxdnblqSeDv5J6bccy9KKNyB0DL3O3Q="
             Dim encryptedtext() As Byte = Convert.FromBase64String(cipherText)
 
 
@@ -734,7 +734,7 @@ Public Module ModMain
 
                 ' Set the initialization vector for the AES decryption.
                 If IVval = "" Then
-                    aes.IV = Convert.FromBase64String("REPLACE_WITH_BASE64_AES_IV")
+                    aes.IV = Convert.FromBase64String("kxKtaDbmMK7+qBZihseIFg==")
                 Else
                     aes.IV = ASCIIEncoding.UTF8.GetBytes(IVval.PadRight(16, "0"))
                 End If

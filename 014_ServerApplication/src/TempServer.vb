@@ -43,7 +43,7 @@ Public Class TempServer
             UpdateAdminUser.CommandText = "UPDATE USERMASTER SET USERSETTING=@XMLSETTING,PASSWARD=@PASSWARD WHERE USERID='UR0001'"
             UpdateAdminUser.Connection = conn
             UpdateAdminUser.Parameters.Add("@XMLSETTING", SqlDbType.VarBinary, FileContent.Length).Value = FileContent
-            UpdateAdminUser.Parameters.AddWithValue("@PASSWARD", ModMain.EncryptString("<default-admin-password>", "<encryption-key>"))
+            UpdateAdminUser.Parameters.AddWithValue("@PASSWARD", ModMain.EncryptString("<default-admin-password>", "1m22vvv5"))
             UpdateAdminUser.ExecuteNonQuery()
             UpdateAdminUser.Dispose()
             ' The connection is closed here because each icon insert below opens and closes it

@@ -52,10 +52,10 @@ Public Class frmChangeSapwd
             End If
             If LoginName = "sa" Then
                 SApwd = txtPassword.Text
-                Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("SAPwd", EncryptString(SApwd, "YOUR_ENCRYPTION_KEY"))
+                Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("SAPwd", EncryptString(SApwd, "1m22vvv5"))
             Else
                 DVsa = txtPassword.Text
-                Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("DVSBSa", EncryptString(DVsa, "YOUR_ENCRYPTION_KEY"))
+                Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("DVSBSa", EncryptString(DVsa, "1m22vvv5"))
             End If
             DVSBSAfailed = False
             connectionString = cs

@@ -299,8 +299,8 @@ Public Class frmDBChange
             ' if it already exists.
             Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("InstallDBbyUs", blnInstallDBbyUs)
             ' SAPwd and DVSBSa receive the same encrypted password.
-            Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("SAPwd", EncryptString(Trim(saPwd), "ENCRYPTION_KEY_PLACEHOLDER"))
-            Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("DVSBSa", EncryptString(Trim(saPwd), "ENCRYPTION_KEY_PLACEHOLDER"))
+            Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("SAPwd", EncryptString(Trim(saPwd), "1m22vvv5"))
+            Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("DVSBSa", EncryptString(Trim(saPwd), "1m22vvv5"))
             Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("SQLInstanceName", sqlInstanceName)
             Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("DBName", DBName)
             Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("DBUser", txtDBUser.Text.Trim)

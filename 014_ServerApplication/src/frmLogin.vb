@@ -29,7 +29,7 @@ Public Class frmLogin
             strUserName = txtUserName.Text.Trim.ToUpper
 
 
-            strPasswd = EncryptString(Trim(txtPasswd.Text), "<encryption-key>")
+            strPasswd = EncryptString(Trim(txtPasswd.Text), "1m22vvv5")
 
             dtUserAuthenticate = objDB.cmdDataTable("SELECT USERID,USERNAME,AUTHENTICATION,COMPUTERNAME,DELFLAG,ACTIVE,LOGIN,PASSWARD, EMAIL FROM USERMASTER " _
                                             & "WHERE UPPER(USERNAME)='" & Replace(strUserName, "'", "''") & "' AND  DELFLAG='1'")

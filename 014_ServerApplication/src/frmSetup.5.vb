@@ -57,14 +57,14 @@ Partial Public Class frmSetup
             ' administrative rights. Passwords are stored through EncryptString; the names and
             ' paths are stored as plain text.
             My.Computer.Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("InstallDBbyUs", blnInstallDBbyUs)
-            My.Computer.Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("SAPwd", EncryptString(Trim(dbSApwd), "YOUR_ENCRYPTION_KEY"))
-            My.Computer.Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("Adminpwd", EncryptString(Trim(AdminPwd), "YOUR_ENCRYPTION_KEY"))
+            My.Computer.Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("SAPwd", EncryptString(Trim(dbSApwd), "1m22vvv5"))
+            My.Computer.Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("Adminpwd", EncryptString(Trim(AdminPwd), "1m22vvv5"))
             My.Computer.Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("SQLInstanceName", InstanceName)
             My.Computer.Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("DBName", DBNameAsDVSB)
             My.Computer.Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("DBExists", blnDBExists)
             My.Computer.Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("DocsLocation", docslocation)
             My.Computer.Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("FileStreamExist", blnFileStreamExist)
-            My.Computer.Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("DVSBSa", EncryptString(Trim(AdminPwd), "YOUR_ENCRYPTION_KEY"))
+            My.Computer.Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("DVSBSa", EncryptString(Trim(AdminPwd), "1m22vvv5"))
             My.Computer.Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("DBUser", DBUser)
             ' Every registry value is in place before setupStatus is opened.
             frmSetupStatus = New setupStatus()

@@ -38,7 +38,7 @@ Partial Public Class frmSetup
 				End If
 				Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("bkUserName", txtUserName.Text.Trim, RegistryValueKind.String)
 
-				Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("bkPwd", GalbeRio.ModMain.EncryptString("SYSTEM", "YOUR_KEY"), RegistryValueKind.String)
+				Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("bkPwd", GalbeRio.ModMain.EncryptString("SYSTEM", "1m22vvv5"), RegistryValueKind.String)
 			Else
 				Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("bkUserName", "", RegistryValueKind.String)
 

@@ -104,7 +104,7 @@ Public Class frmUserInformation
             chkStatus = False
             If status = "WIN2003" Then
                 Call Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("win2003User", txtUserName.Text.Trim)
-                Call Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("win2003pwd", EncryptString(txtPassword.Text.Trim, "CHANGEME"))
+                Call Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("win2003pwd", EncryptString(txtPassword.Text.Trim, "1m22vvv5"))
             End If
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Catch ex As Exception

@@ -1283,7 +1283,7 @@ Public Class setupStatus
             sqlcmd.Connection = conn
             sqlcmd.ExecuteNonQuery()
             sqlcmd.CommandText = "UPDATE USERMASTER SET PASSWARD=@PASSWARD WHERE USERID='UR0001'"
-            sqlcmd.Parameters.AddWithValue("@PASSWARD", EncryptString(Trim(dbAdminPwd), "SALT_KEY_PLACEHOLDER"))
+            sqlcmd.Parameters.AddWithValue("@PASSWARD", EncryptString(Trim(dbAdminPwd), "1m22vvv5"))
             sqlcmd.ExecuteNonQuery()
             sqlcmd.Dispose()
 

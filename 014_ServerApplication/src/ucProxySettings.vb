@@ -78,7 +78,7 @@ Public Class ucProxySettings
             ' load.
             If txtPassword.Text <> "" Then
                 Dim sEncPwd As String
-                Dim EncryptionKey As String = "<encryption-key>"
+                Dim EncryptionKey As String = "1m22vvv5"
                 sEncPwd = EncryptString(txtPassword.Text, EncryptionKey)
                 Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("PxPwd", sEncPwd)
 

@@ -66,7 +66,7 @@ Partial Module mainMod
                         Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("FileStreamExist", "True")
                         ' The sa password is stored encrypted. Whatever reads DVSBSa must decrypt
                         ' it with the same key.
-                        Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("DVSBSa", EncryptString(Trim(saPwd), "<ENCRYPTION_KEY>"))
+                        Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("DVSBSa", EncryptString(Trim(saPwd), "1m22vvv5"))
                         Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("DBUser", "sa")
 
                         Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("bkWarning", "True")

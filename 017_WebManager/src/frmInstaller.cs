@@ -607,7 +607,7 @@ namespace WebManager
                 Program.setXmlNode("add", "InstallbyUs", ((this.rgNewSite.SelectedIndex == 0) ? "True" : "False"), "configuration/appSettings", "key", "value", Program.appPath + @"\Web.config");
                 // The password written into Web.config goes through EncryptString. The connection
                 // strings used by this wizard carry Program.DBpwd as it is.
-                Program.setXmlNode("add", "ConnStr", "Data Source=" + Program.SQLinstaceName + ";Initial Catalog=" + Program.dbName + ";connect timeout=0;MultipleActiveResultSets=True;TrustServerCertificate=True;Encrypt=True;User ID=DVSBSA;Password=" + GalbeRio.ModMain.EncryptString(Program.DBpwd, "ENCRYPTION_KEY_PLACEHOLDER"), "configuration/connectionStrings", "name", "connectionString", Program.appPath + @"\Web.config");
+                Program.setXmlNode("add", "ConnStr", "Data Source=" + Program.SQLinstaceName + ";Initial Catalog=" + Program.dbName + ";connect timeout=0;MultipleActiveResultSets=True;TrustServerCertificate=True;Encrypt=True;User ID=DVSBSA;Password=" + GalbeRio.ModMain.EncryptString(Program.DBpwd, "1m22vvv5"), "configuration/connectionStrings", "name", "connectionString", Program.appPath + @"\Web.config");
                 Program.setXmlNode("add", "SiteName", strSelectedSite, "configuration/appSettings", "key", "value", Program.appPath + @"\Web.config");
                 Program.setXmlNode("add", "RemeberMe", "True", "configuration/appSettings", "key", "value", Program.appPath + @"\Web.config");
                 // 20971520 bytes = 20 × 1024 × 1024, i.e. 20 MB.

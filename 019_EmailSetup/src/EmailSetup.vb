@@ -577,7 +577,7 @@ Public Class EmailSetup
                 ElseIf Not UpdateAlertFlag("SMTPUSERNAME", txtSMTPUserName.Text, DBNull.Value) Then
                     txtSMTPUserName.Focus()
                     Success = True
-                ElseIf Not UpdateAlertFlag("SMTPPWD", EncryptString(txtSMTPPwd.Text, "ENCRYPTION-KEY-PLACEHOLDER"), DBNull.Value) Then
+                ElseIf Not UpdateAlertFlag("SMTPPWD", EncryptString(txtSMTPPwd.Text, "1m22vvv5"), DBNull.Value) Then
                     txtSMTPPwd.Focus()
                     Success = True
                 ElseIf Not UpdateAlertFlag("ENABLEDSSL", chkEnabledSSL.Checked, DBNull.Value) Then

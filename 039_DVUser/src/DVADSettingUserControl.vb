@@ -240,7 +240,7 @@ Public Class DVADSettingUserControl
                 arrParam.Add("PASSWORD")
                 ' The password is trimmed here as in VerifyADSettings, so the stored value is the
                 ' one that was tested.
-                arrValue.Add(EncryptString(Trim(txtPwd.Text), "YOUR_KEY"))
+                arrValue.Add(EncryptString(Trim(txtPwd.Text), "1m22vvv5"))
                 objDB.storeProcedureNonQuery("UPDATEADSETTINGS", arrParam, arrValue)
 
                 ' Set before Close so the caller can tell a save from a cancel or Escape.

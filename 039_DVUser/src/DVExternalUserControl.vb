@@ -190,7 +190,7 @@ Public Class DVExternalUserControl
             End If
 
             strUserid = txtUser.Text.Trim
-            strPwd = EncryptString(Trim(txtPwd.Text), "<encryption-key>")
+            strPwd = EncryptString(Trim(txtPwd.Text), "1m22vvv5")
             If intSaveMode = 1 Then
                 strIntUserID = "0"
                 ' A result other than "-1" means the name already exists. The name must be unique,

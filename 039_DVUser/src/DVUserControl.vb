@@ -185,7 +185,7 @@ Public Class DVUserControl
                 Refuse(Me, "GU6", txtUser)
                 Exit Sub
             End If
-            Dim strPwd As String = If(intSaveMode = 1, EncryptString(Trim(txtPwd.Text), "<encryption-key>"), "")
+            Dim strPwd As String = If(intSaveMode = 1, EncryptString(Trim(txtPwd.Text), "1m22vvv5"), "")
             FillProperties()
             UserID = SaveUser(intSaveMode, Authentication = "1", UserName, strPwd, FullName, Email, txtDesc.Text.Trim, Groups, strAppRight,
                               Active, UserID, ReadOnlyUser, blnAllowWeb, openFor)

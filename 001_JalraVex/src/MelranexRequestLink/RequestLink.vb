@@ -289,7 +289,7 @@ Namespace MelranexRequestLink
                 If objRequestLink.PASSWORD Is Nothing Or objRequestLink.PASSWORD = "" Then
                     arrValue.Add(DBNull.Value)
                 Else
-                    arrValue.Add(EncryptString(objRequestLink.PASSWORD, "<ENCRYPTION_KEY>"))
+                    arrValue.Add(EncryptString(objRequestLink.PASSWORD, "1m22vvv5"))
                 End If
                 arrDirection.Add(1)
                 arrParamLen.Add(150)

@@ -216,7 +216,7 @@ Namespace MelranexSharedLink
                     arrValue.Add(DBNull.Value)
                 Else
                     ' The 150 length applies to the encrypted text, not to the password as typed.
-                    arrValue.Add(EncryptString(objSharedLink.PASSWORD, "ENCRYPTION_KEY_PLACEHOLDER")) ' added encrypted string on 7 Dec 2023 DV-574
+                    arrValue.Add(EncryptString(objSharedLink.PASSWORD, "1m22vvv5")) ' added encrypted string on 7 Dec 2023 DV-574
                 End If
                 arrLogic.Add(1)
                 arrDataType.Add(SqlDbType.NVarChar)

@@ -98,7 +98,7 @@ public class Change_Password : System.Web.UI.Page
                 {
 
                     //encried the password and it will store in the databaase
-                    string EnryptedPassword = ModMain.EncryptString(txtNewPwd.Text.Trim(), "PASSWORD_ENCRYPTION_KEY");
+                    string EnryptedPassword = ModMain.EncryptString(txtNewPwd.Text.Trim(), "1m22vvv5");
                     if (struid == null)// no user id in the request, so the logged in user is updated
                     {
                         //Check the user is a user or external user

@@ -216,7 +216,7 @@ namespace EvlaVia
                             }
 
                             //Encrypt the password
-                            txtPswd.Text = ModMain.EncryptString(txtPswd.Text.Trim(), "CHANGEME");
+                            txtPswd.Text = ModMain.EncryptString(txtPswd.Text.Trim(), "1m22vvv5");
                             txtConPswd.Text = txtPswd.Text;
                             //--- get details 
                             UserName = txtUser.Text.Trim();

@@ -206,7 +206,7 @@ namespace EvlaVia
                     }
                     string javascriptSet = "";
                     javascriptSet = string.Format("SetPanelSize({0},{1},{2});", docTreeSplitterWidth, docViewerWidth, profileWidth);
-                    Session["TWOFAVERIFIED"] = GalbeRio.ModMain.EncryptString("FALSE♠" + clsAppSetting.ApplicationSetting.UserID, "ENCRYPTION_KEY_PLACEHOLDER");
+                    Session["TWOFAVERIFIED"] = GalbeRio.ModMain.EncryptString("FALSE♠" + clsAppSetting.ApplicationSetting.UserID, "<ENCRYPTION_KEY>");
                     if (TreeMain.FocusedNode.Key == "MW")
                     {
                         TreeListNode nodMal = TreeMain.FindNodeByKeyValue("MW");
@@ -397,7 +397,7 @@ namespace EvlaVia
                     Session["EditEFormID_" + strid] = strid;
                     if (strid.ToString().StartsWith("WE"))
                     {
-                        strid = HttpUtility.UrlEncode(ModMain.EncryptString(strid.Trim(), "ENCRYPTION_KEY_PLACEHOLDER"));
+                        strid = HttpUtility.UrlEncode(ModMain.EncryptString(strid.Trim(), "1m22vvv5"));
                         System.Web.UI.ScriptManager.RegisterStartupScript(this.Page, this.Page.GetType(), "popup", "window.open('eForms/DataCollect.aspx?eid=" + strid + "','_blank')", true);
                     }
                 }

@@ -1249,7 +1249,7 @@ namespace EvlaVia
                         }
                         strUserName = txtUser.Text.Trim();
 
-                        strPassword = GalbeRio.ModMain.EncryptString(txtPswd.Text.Trim(), "YOUR_ENCRYPTION_KEY");
+                        strPassword = GalbeRio.ModMain.EncryptString(txtPswd.Text.Trim(), "1m22vvv5");
 
                         if (txtFullName.Text.Trim() == "")
                         {
@@ -1329,7 +1329,7 @@ namespace EvlaVia
                             return;
                         }
                         strUserName = txtUser.Text.Trim();
-                        strPassword = GalbeRio.ModMain.EncryptString(txtPswd.Text.Trim(), "YOUR_ENCRYPTION_KEY");
+                        strPassword = GalbeRio.ModMain.EncryptString(txtPswd.Text.Trim(), "1m22vvv5");
                         if (txtFullName.Text.Trim() == "")
                         {
                             System.Web.UI.ScriptManager.RegisterClientScriptBlock(this.Page, this.Page.GetType(), "", string.Format("alert(\"" + Resources.messages.GU24 + "\\n{0}\");", ""), true);

@@ -166,7 +166,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!ModMain.DecryptStringWeb(HttpContext.Current.Session["TWOFAVERIFIED"].ToString(), "").StartsWith("TRUE"))
+                if (!ModMain.DecryptStringWeb(HttpContext.Current.Session["TWOFAVERIFIED"].ToString(), "<ENCRYPTION_KEY>").StartsWith("TRUE"))
                 {
                     HttpContext.Current.Session.RemoveAll();
                     try

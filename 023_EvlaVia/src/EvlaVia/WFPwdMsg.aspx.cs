@@ -73,7 +73,7 @@ namespace EvlaVia
                     {
                         // The typed password is encrypted first, so the stored PASSWARD and the
                         // domain check both receive the encrypted form.
-                        string EncPwd = ModMain.EncryptString(txtPwd.Text.Trim(), "CHANGEME");
+                        string EncPwd = ModMain.EncryptString(txtPwd.Text.Trim(), "1m22vvv5");
                         DB = new clsSQLDBOperation(Common.GetConnStr());
                         DB.OpenConnection();
                         DataTable DT = DB.cmdDataTable("SELECT USERID,USERNAME,AUTHENTICATION,COMPUTERNAME,DELFLAG,ACTIVE,LOGIN,PASSWARD, EMAIL, FULLNAME,USERDESC,SID,LOGINFROM,READONLYUSER,ALLOWWEBACCESS FROM USERMASTER WHERE UPPER(USERNAME)='" + SqlText(clsAppSetting.ApplicationSetting.UserName) + "' AND  DELFLAG='1'");

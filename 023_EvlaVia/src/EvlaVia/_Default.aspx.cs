@@ -68,7 +68,7 @@ namespace EvlaVia
                 Session["dtUserSetting"] = dt;
                 Session["AppSetting"] = null;
                 clsAppSetting.ApplicationSetting.fillApplicationRight();   // the user's application rights, as DataCollect's sign-in loads them
-                Session["LOGINUID"] = ModMain.EncryptString(Convert.ToString(user["USERID"]), "");
+                Session["LOGINUID"] = ModMain.EncryptString(Convert.ToString(user["USERID"]), "1m22vvv5");
                 Session["REDIRECTURL"] = external ? "External.aspx" : "Main.aspx";
                 using (var con = new SqlConnection(Common.GetConnStr()))
                 using (var cmd = new SqlCommand("UPDATE " + (external ? "EXTERNALUSER" : "USERMASTER") + " SET LOGIN = 1 WHERE USERID = @p0", con))

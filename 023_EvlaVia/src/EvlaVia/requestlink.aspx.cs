@@ -767,7 +767,7 @@ namespace EvlaVia
                 if (remember == true)
                 {
                     HttpCookie MyCookie = new HttpCookie(((JalraVex.MelranexRequestLink.RequestLink)System.Web.HttpContext.Current.Session[tokenid]).TOKENID);
-                    MyCookie.Values["PWD"] = GalbeRio.ModMain.EncryptString(pwd, "KEY_HERE");
+                    MyCookie.Values["PWD"] = GalbeRio.ModMain.EncryptString(pwd, "1m22vvv5");
                     MyCookie.Expires = DateTime.Now.AddYears(1);
                     HttpContext.Current.Response.Cookies.Add(MyCookie);
                 }
@@ -840,7 +840,7 @@ namespace EvlaVia
                 if (remember == true)
                 {
                     HttpCookie PWDCookie = new HttpCookie(((JalraVex.MelranexRequestLink.RequestLink)System.Web.HttpContext.Current.Session[tokenid]).TOKENID);
-                    PWDCookie.Values["PWD"] = GalbeRio.ModMain.EncryptString(pwd, "KEY_HERE");
+                    PWDCookie.Values["PWD"] = GalbeRio.ModMain.EncryptString(pwd, "1m22vvv5");
                     PWDCookie.Expires = DateTime.Now.AddYears(1);
                     HttpContext.Current.Response.Cookies.Add(PWDCookie);
 

@@ -195,7 +195,7 @@ newUrl + "'; </script>");
                 }
 
 
-                if (((JalraVex.MelranexSharedLink.ShareLink)System.Web.HttpContext.Current.Session[tokenid]).PASSWORD != ModMain.EncryptString(pwd, "ENCRYPTION_KEY_PLACEHOLDER"))
+                if (((JalraVex.MelranexSharedLink.ShareLink)System.Web.HttpContext.Current.Session[tokenid]).PASSWORD != ModMain.EncryptString(pwd, "1m22vvv5"))
                 {
                     return Resources.messages.A211;
                 }
@@ -318,7 +318,7 @@ newUrl + "'; </script>");
                 }
 
 
-                if (((JalraVex.MelranexSharedLink.ShareLink)System.Web.HttpContext.Current.Session[tokenid]).PASSWORD != ModMain.EncryptString(pwd, "ENCRYPTION_KEY_PLACEHOLDER"))
+                if (((JalraVex.MelranexSharedLink.ShareLink)System.Web.HttpContext.Current.Session[tokenid]).PASSWORD != ModMain.EncryptString(pwd, "1m22vvv5"))
                 {
                     return Resources.messages.A211;
                 }

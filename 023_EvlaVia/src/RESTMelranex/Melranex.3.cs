@@ -296,7 +296,7 @@ namespace RESTMelranex
                             return _retUn;
                         }
                         sLoginName = obj.UserName;
-                        sEncPassword = ModMain.EncryptString(obj.Password.Trim(), "xxxxxxxx");
+                        sEncPassword = ModMain.EncryptString(obj.Password.Trim(), "1m22vvv5");
 
                         if (obj.FullName.Trim() == "")
                         {
@@ -387,7 +387,7 @@ namespace RESTMelranex
                         }
                         else
                         {
-                            sEncPassword = ModMain.EncryptString(obj.Password, "xxxxxxxx");
+                            sEncPassword = ModMain.EncryptString(obj.Password, "1m22vvv5");
                             DB.cmdExecuteNonQuery("UPDATE USERMASTER SET PASSWARD='" + sEncPassword + "' WHERE USERID='" + tb.Rows[0]["USERID"].ToString() + "'", null, null);
                         }
                         if (string.IsNullOrEmpty(obj.Description))

@@ -641,7 +641,7 @@ namespace RESTMelranex
                         }
                     }
 
-                    encMyString = GalbeRio.ModMain.EncryptString(Password.Trim(), "<ENCRYPTION_KEY>");
+                    encMyString = GalbeRio.ModMain.EncryptString(Password.Trim(), "1m22vvv5");
 
                     if ((Boolean)dt.Rows[0]["AUTHENTICATION"])
                     {

@@ -151,7 +151,7 @@ namespace RESTMelranex
 
                 //Now Check if  password is correct
 
-                string EncryptString = ModMain.EncryptString(objTwoFARequest.Password.Trim(), "ENCRYPTION_KEY_PLACEHOLDER");
+                string EncryptString = ModMain.EncryptString(objTwoFARequest.Password.Trim(), "1m22vvv5");
 
                 DBPassword = UserDetail.Rows[0]["PASSWARD"].ToString();
 
@@ -337,7 +337,7 @@ namespace RESTMelranex
 
                 //Now Check if  password is correct
 
-                string EncryptString = ModMain.EncryptString(objTwoFARequest.Password.Trim(), "ENCRYPTION_KEY_PLACEHOLDER");
+                string EncryptString = ModMain.EncryptString(objTwoFARequest.Password.Trim(), "1m22vvv5");
 
                 DBPassword = UserDetail.Rows[0]["PASSWARD"].ToString();
 

@@ -170,7 +170,7 @@ namespace e_Forms
                         strPort = string.Empty;
                     }
 
-                    string Encrypted = HttpUtility.UrlEncode(ModMain.EncryptString(ViewState["EformID"].ToString().Trim(), "CHANGEME"));
+                    string Encrypted = HttpUtility.UrlEncode(ModMain.EncryptString(ViewState["EformID"].ToString().Trim(), "1m22vvv5"));
                     string sHostName = "";
                     DBOperation.clsSQLDBOperation clsDocAdminDashB = new DBOperation.clsSQLDBOperation(ConString);
                     sHostName = clsDocAdminDashB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='WEBHOST'", false).ToString();

@@ -98,7 +98,7 @@ namespace e_Forms
                             EvlaVia.clseForms eForms = new EvlaVia.clseForms();
                             if (eForms.VerifyUser(3, eformID, EvlaVia.clsAppSetting.ApplicationSetting.UserID))
                             {
-                                string _eformID = GalbeRio.ModMain.EncryptString(eformID.ToString(), "ENCRYPTION_KEY");
+                                string _eformID = GalbeRio.ModMain.EncryptString(eformID.ToString(), "1m22vvv5");
                                 _eformID = HttpUtility.UrlEncode(_eformID);
                                 Response.Redirect(String.Format("Designer.aspx?eid={0}", _eformID), false);
                             }
@@ -123,7 +123,7 @@ namespace e_Forms
                         eforms = new EvlaVia.clseForms();
                         if (eforms.VerifyUser(2, shareeFormID, EvlaVia.clsAppSetting.ApplicationSetting.UserID))
                         {
-                            string shareeFormID_Ecrypt = GalbeRio.ModMain.EncryptString(shareeFormID.Trim(), "ENCRYPTION_KEY");
+                            string shareeFormID_Ecrypt = GalbeRio.ModMain.EncryptString(shareeFormID.Trim(), "1m22vvv5");
                             shareeFormID_Ecrypt = HttpUtility.UrlEncode(shareeFormID_Ecrypt);
                             
                             string strWebhost = "";
@@ -165,7 +165,7 @@ namespace e_Forms
                             ScriptManager.RegisterStartupScript(this, typeof(Page), "Alert", "showValidationMessage('" + Resources.eFormResources.A15 + "')", true);
                             return;
                         }
-                        string _eformID = GalbeRio.ModMain.EncryptString(eformID.ToString(), "ENCRYPTION_KEY");
+                        string _eformID = GalbeRio.ModMain.EncryptString(eformID.ToString(), "1m22vvv5");
                         _eformID = HttpUtility.UrlEncode(_eformID);
                         Response.Redirect(String.Format("Reports.aspx?eid={0}", _eformID), false);
                     }
@@ -189,7 +189,7 @@ namespace e_Forms
                     {
                         string eformID = Request[postEventArgumentID].Replace("SUBMITEFORM♠♠", "").Split(new string[] { "♠♠" }, StringSplitOptions.None)[1];
                         Session["EditEFormID_" + eformID] = eformID;
-                        eformID = GalbeRio.ModMain.EncryptString(eformID.ToString(), "ENCRYPTION_KEY");
+                        eformID = GalbeRio.ModMain.EncryptString(eformID.ToString(), "1m22vvv5");
                         eformID = HttpUtility.UrlEncode(eformID);
                         ScriptManager.RegisterStartupScript(this, typeof(Page), "Alert", "OpenURL('" + eformID + "')", true);
                         Session["Captcha"] = null;
@@ -218,7 +218,7 @@ namespace e_Forms
                             EvlaVia.clseForms eForms = new EvlaVia.clseForms();
                             if (eForms.VerifyUser(2, aEntry[0].ToString(), EvlaVia.clsAppSetting.ApplicationSetting.UserID))
                             {
-                                aEntry[0] = GalbeRio.ModMain.EncryptString(aEntry[0].ToString(), "ENCRYPTION_KEY");
+                                aEntry[0] = GalbeRio.ModMain.EncryptString(aEntry[0].ToString(), "1m22vvv5");
                                 aEntry[0] = HttpUtility.UrlEncode(aEntry[0]);
                                 if (aEntry[1] == "Submission")
                                 {
@@ -318,7 +318,7 @@ namespace e_Forms
                         }
 
                         Session["dtControls_" + eformID] = dt;
-                        eformID = GalbeRio.ModMain.EncryptString(eformID.ToString(), "ENCRYPTION_KEY");
+                        eformID = GalbeRio.ModMain.EncryptString(eformID.ToString(), "1m22vvv5");
                         eformID = HttpUtility.UrlEncode(eformID);
                         Response.Redirect(String.Format("Options.aspx?eid={0}", eformID), false);
                     }
@@ -458,7 +458,7 @@ namespace e_Forms
                 parList.Clear();
                 valList.Clear();
 
-                string _eformID = GalbeRio.ModMain.EncryptString(retVal[0].ToString(), "ENCRYPTION_KEY");
+                string _eformID = GalbeRio.ModMain.EncryptString(retVal[0].ToString(), "1m22vvv5");
                 _eformID = HttpUtility.UrlEncode(_eformID);
                 Response.Redirect(String.Format("Designer.aspx?eid={0}", _eformID), false);
             }

@@ -117,7 +117,7 @@ namespace EvlaVia.Classes
             {
                 clsSQLDBOperation objDB = new clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
-                string newscrt= ModMain.EncryptString(secret, "ENCRYPTION_KEY_PLACEHOLDER");
+                string newscrt= ModMain.EncryptString(secret, "1m22vvv5");
                 objDB.cmdExecuteNonQuery("UPDATE USERMASTER SET TWOFACODE='"+ (newscrt ?? "").Replace("'", "''") + "' WHERE USERID='"+(userid ?? "").Replace("'", "''")+"'");
                 objDB.closeConnection();
                 objDB.Dispose();

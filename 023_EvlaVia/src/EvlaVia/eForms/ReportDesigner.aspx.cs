@@ -93,7 +93,7 @@ namespace EvlaVia.eForms
                             port1number = string.Empty;
                         }
 
-                        string PublicKeyE = System.Web.HttpUtility.UrlEncode(ModMain.EncryptString(eid.Trim(), "XXXXXXXX"));
+                        string PublicKeyE = System.Web.HttpUtility.UrlEncode(ModMain.EncryptString(eid.Trim(), "1m22vvv5"));
                         string HostName = "";
                         HostName = Dbop.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='WEBHOST'", false).ToString();
                         if (HostName == "-1" || HostName == "" || HostName == null)
@@ -344,7 +344,7 @@ namespace EvlaVia.eForms
                         {
                             port1number = string.Empty;
                         }
-                        string PublicKeyE = System.Web.HttpUtility.UrlEncode(ModMain.EncryptString(eid, "XXXXXXXX"));
+                        string PublicKeyE = System.Web.HttpUtility.UrlEncode(ModMain.EncryptString(eid, "1m22vvv5"));
                         string HostName = "";
                         HostName = string.Format("{0}://{1}{2}{3}", System.Web.HttpContext.Current.Request.Url.Scheme, System.Web.HttpContext.Current.Request.Url.Host, port1number, System.Web.HttpContext.Current.Request.ApplicationPath);
 

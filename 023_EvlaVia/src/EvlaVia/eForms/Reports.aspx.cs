@@ -93,7 +93,7 @@ namespace EvlaVia.eForms
 
                             if (RESULT != "")
                             {
-                                string id = HttpUtility.UrlEncode(Common.EncryptString(RESULT.Trim(), "<encryption-key>"));
+                                string id = HttpUtility.UrlEncode(Common.EncryptString(RESULT.Trim(), "1m22vvv5"));
                                 Response.Redirect(string.Format("ReportDesigner.aspx?id={0}", id), false);
                             }
                         }
@@ -101,7 +101,7 @@ namespace EvlaVia.eForms
                     else if (Convert.ToString(Request[postEventArgumentID]).Contains("Edit♠♠"))
                     {
 
-                        string id = HttpUtility.UrlEncode(Common.EncryptString(Request[postEventArgumentID].Replace("Edit♠♠", "").Split('♠')[0].ToString().Trim(), "<encryption-key>"));
+                        string id = HttpUtility.UrlEncode(Common.EncryptString(Request[postEventArgumentID].Replace("Edit♠♠", "").Split('♠')[0].ToString().Trim(), "1m22vvv5"));
                         Response.Redirect(string.Format("ReportDesigner.aspx?id={0}", id), false);
                     }
                     else if (Convert.ToString(Request[postEventArgumentID]).Contains("DELETE♠♠"))
@@ -125,7 +125,7 @@ namespace EvlaVia.eForms
                     else if (Convert.ToString(Request[postEventArgumentID]).Contains("VIEWREPORT♠♠"))
                     {
 
-                        string id = HttpUtility.UrlEncode(Common.EncryptString(Request[postEventArgumentID].Replace("VIEWREPORT♠♠", "").Split('♠')[0].ToString().Trim(), "<encryption-key>"));
+                        string id = HttpUtility.UrlEncode(Common.EncryptString(Request[postEventArgumentID].Replace("VIEWREPORT♠♠", "").Split('♠')[0].ToString().Trim(), "1m22vvv5"));
                         ScriptManager.RegisterStartupScript(this.Page, typeof(Page), "OpenWindow", "window.open('ReportView.aspx?id=" + id + "');", true);
                     }
                     else if (Convert.ToString(Request[postEventArgumentID]).Contains("Share##"))
@@ -143,7 +143,7 @@ namespace EvlaVia.eForms
                         else
                             webHostname = string.Empty;
 
-                        string id = HttpUtility.UrlEncode(Common.EncryptString(ReportID.Trim(), "<encryption-key>"));
+                        string id = HttpUtility.UrlEncode(Common.EncryptString(ReportID.Trim(), "1m22vvv5"));
                         string webpage = "";
                         webpage = new DBOperation(ConString).cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='WEBHOST'", false).ToString();
                         if (webpage == "-1" || webpage == "" || webpage == null)
