@@ -1,12 +1,13 @@
 // The client's settings (HKCU Software\Melranex\DVSB) as the client's setup and login leave them for the user who
 // signed in: the administrator UR0001 on the database scripts/sqlserver.sh made. Run by csharp after that script:
-//   SQLSTANDIN_PORT=14333 csharp scripts/client-settings.cs
+//   SQLSTANDIN_PORT=14333 csharp -r:004_GalbeRio/src/bin/Debug/net48/GalbeRio.dll scripts/client-settings.cs
 var env = System.Environment.GetEnvironmentVariables();
-string port = (string)env["SQLSTANDIN_PORT"] ?? "14333", db = (string)env["DVSB_DB"] ?? "DVSB";
+string port = (string)env["SQLSTANDIN_PORT"] ?? "14333", db = (string)env["DVSB_DB"] ?? "DVSB", pwd = (string)env["DVSB_SAPWD"] ?? "standin";
 var key = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@"Software\Melranex\DVSB");
 key.SetValue("SYSLG", "UR0001");
 key.SetValue("SQLINSTANCENAME", "127.0.0.1," + port);
 key.SetValue("DBNAME", db);
+key.SetValue("DBPWD", GalbeRio.ModMain.EncryptString(pwd, "1m22vvv5"));   // the DVSBSA password, as the client's setup stores it
 key.SetValue("LNCULTURE", "en-US");
 key.SetValue("LIn", "True");   // signed in: the add-ins ask for it (and a running dvClient) before each job
 key.Close();

@@ -6,7 +6,9 @@ using System.IO;
 using System.Text.RegularExpressions;
 
 var env = System.Environment.GetEnvironmentVariables();
-string port = (string)env["SQLSTANDIN_PORT"], src = (string)env["DVSB_SQL_DIR"], db = (string)env["DVSB_DB"], docs = (string)env["DVSB_DOCS"], pwd = (string)env["DVSB_SAPWD"];
+string port = (string)env["SQLSTANDIN_PORT"], src = (string)env["DVSB_SQL_DIR"], db = (string)env["DVSB_DB"], docs = (string)env["DVSB_DOCS"], pwd = (string)env["DVSB_SAPWD"], adminPwd = (string)env["DVSB_ADMINPWD"];
+// Setup stores each password as GalbeRio encrypts it (frmSetup: EncryptString(value, "1m22vvv5")).
+System.Func<string, string> Enc = v => GalbeRio.ModMain.EncryptString(v, "1m22vvv5");
 string instance = "127.0.0.1," + port;
 var cs = new SqlConnectionStringBuilder { DataSource = instance, UserID = "sa", Password = pwd, InitialCatalog = "master", Encrypt = true, TrustServerCertificate = true };
 
@@ -32,26 +34,24 @@ using (var c = new SqlConnection(cs.ConnectionString))
         RunScript(c, Regex.Replace(Regex.Replace(Read("DVSBPROC.sql"), @"\bDVSB\b", db), "<<SampleXXXDatabase>>", "General"));
         RunScript(c, Regex.Replace(Read("DEFAULTEFORMS.sql"), @"\bDVSB\b", db));
         RunScript(c, Read("CREATEMELRANEXLOGIN.sql").Replace("DVSBSA_8uSr@CLd8", pwd.Replace("'", "''")));
-        // Setup's last step stores the admin's password as EncryptString gives it; with the placeholder key that is empty.
+        // Setup's last step copies the stored (encrypted) Adminpwd into the administrator's row (setupStatus).
         var admin = new SqlCommand("USE [" + db.Replace("]", "]]") + "]; UPDATE USERMASTER SET PASSWARD=@p WHERE USERID='UR0001'", c);
-        admin.Parameters.AddWithValue("@p", "");
+        admin.Parameters.AddWithValue("@p", Enc(adminPwd));
         admin.ExecuteNonQuery();
         System.Console.WriteLine("database " + db + " created");
     }
 }
 } catch (System.Exception e) { System.Console.Error.WriteLine(e.Message); System.Environment.Exit(1); }
 
-// The passwords stay plain: the product encrypts them with a key that is a placeholder here, and the stand-in
-// takes any password.
 var key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"Software\Melranex\DVSB\Server");
 // In the forms setup writes and the Server Manager reads: HOST\INSTANCE (the client connects by the port when one is
 // given) and the repository folder ending in "\DVSB Data" (MONO_IOMAP=all maps the backslash).
 key.SetValue("SQLInstanceName", @"127.0.0.1\MELRANEX," + port);
 key.SetValue("DBName", db);
 key.SetValue("DBUser", "sa");
-key.SetValue("SAPwd", pwd);
-key.SetValue("DVSBSa", pwd);
-key.SetValue("Adminpwd", pwd);
+key.SetValue("SAPwd", Enc(pwd));
+key.SetValue("DVSBSa", Enc(pwd));
+key.SetValue("Adminpwd", Enc(adminPwd));
 key.SetValue("DocsLocation", Path.GetDirectoryName(docs) + @"\" + Path.GetFileName(docs));
 key.SetValue("InstallDBbyUs", "True");
 key.SetValue("FileStreamExist", "True");
@@ -62,7 +62,7 @@ key.Close();
 key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"Software\Melranex\TORRIVEL\Server");
 key.SetValue("SQLInstanceName", instance);
 key.SetValue("DBName", db);
-key.SetValue("TORRIVELSa", pwd);
+key.SetValue("TORRIVELSa", Enc(pwd));
 key.Close();
 // The scheduled backup's settings as setup leaves them (014 fmrser's defaults and the folder frmSetup asks for):
 // DVSB_BACKUP (~/DVSB Backup), one file per full backup, every set kept, no scheduled full backup yet.

@@ -2,10 +2,10 @@
 # Starts the SQL Server stand-in (stubs/SqlServer) on 127.0.0.1, creates the database from 014's scripts the way
 # setup does and sets the registry values the programs read under Mono. Usage: scripts/sqlserver.sh [start|stop]
 # Settings (environment): SQLSTANDIN_PORT (14333), SQLSTANDIN_DATA (~/.dvsb-sqlserver), DVSB_DB (DVSB),
-# DVSB_DOCS (~/DVSB Data), DVSB_SAPWD (standin), DVSB_BACKUP (~/DVSB Backup, the scheduled backup's folder).
+# DVSB_DOCS (~/DVSB Data), DVSB_SAPWD (standin), DVSB_ADMINPWD (admin: the administrator ADMIN's password), DVSB_BACKUP (~/DVSB Backup, the scheduled backup's folder).
 set -e
 root="$(cd "$(dirname "$0")/.." && pwd)"
-export SQLSTANDIN_PORT="${SQLSTANDIN_PORT:-14333}" DVSB_DB="${DVSB_DB:-DVSB}" DVSB_SAPWD="${DVSB_SAPWD:-standin}"
+export SQLSTANDIN_PORT="${SQLSTANDIN_PORT:-14333}" DVSB_DB="${DVSB_DB:-DVSB}" DVSB_SAPWD="${DVSB_SAPWD:-standin}" DVSB_ADMINPWD="${DVSB_ADMINPWD:-admin}"
 export DVSB_DOCS="${DVSB_DOCS:-$HOME/DVSB Data}" DVSB_SQL_DIR="${DVSB_SQL_DIR:-$root/014_ServerApplication/src}"
 data="${SQLSTANDIN_DATA:-$HOME/.dvsb-sqlserver}"
 exe="$root/stubs/SqlServer/bin/Debug/net48/SqlServer.exe"
@@ -23,5 +23,7 @@ if ! listening; then
   for i in $(seq 1 100); do listening && break; sleep 0.1; done
   listening || { cat "$data/server.log"; exit 1; }
 fi
-csharp -r:System.Data.dll "$root/scripts/sqlserver-setup.cs"
+galbe="$root/004_GalbeRio/src/bin/Debug/net48"
+[ -f "$galbe/GalbeRio.dll" ] || dotnet build "$root/004_GalbeRio/src/GalbeRio.vbproj" -v q -nologo
+(cd "$galbe" && csharp -r:System.Data.dll -r:GalbeRio.dll "$root/scripts/sqlserver-setup.cs")
 echo "SQL Server stand-in on 127.0.0.1,$SQLSTANDIN_PORT (data in $data)"
