@@ -44,19 +44,25 @@ Public Class EmailSetupTests
     End Sub
 
     <Fact>
-    Public Sub AccountSaveNeedsASenderNameAndStopsAtThePasswordKeyPlaceholder()
+    Public Sub AccountSaveNeedsASenderNameAndThePasswordIsReadBack()
         Dim s As Global.EmailSetup.EmailSetup = Host(New Global.EmailSetup.EmailSetup)
         Dim senderName As TextEdit = Boxes.Find(Of TextEdit)(s, "txtSenderName")
         Dim b As New Boxes
         senderName.Text = ""
         Boxes.Find(Of SimpleButton)(s, "btnSaveSMTP").PerformClick()
         senderName.Text = "DMS Robot"
+        Boxes.Find(Of TextEdit)(s, "txtSMTPPwd").Text = "mail-secret"
         Boxes.Find(Of SimpleButton)(s, "btnSaveSMTP").PerformClick()
         b.Dispose()
         s.ParentForm.Dispose()
-        ' SMTPPWD is saved encrypted under the key, a placeholder here: the writes stop there.
-        Assert.Equal({Boxes.Msg("EA21"), Boxes.Msg("EA3")}, b.Texts)
+        Assert.Equal({Boxes.Msg("EA21"), Boxes.Msg("EA9")}, b.Texts)
         Assert.Equal("DMS Robot", SqlServerFixture.Scalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='SENDERNAME'"))
+        ' SMTPPWD is stored encrypted; the mail senders' settings and the panel opened again read it back.
+        Assert.NotEqual("mail-secret", SqlServerFixture.Scalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='SMTPPWD'"))
+        Assert.Equal("mail-secret", GalbeRio.SMTPSettings.Pwd)
+        s = Host(New Global.EmailSetup.EmailSetup)
+        Assert.Equal("mail-secret", Boxes.Find(Of TextEdit)(s, "txtSMTPPwd").Text)
+        s.ParentForm.Dispose()
     End Sub
 
     <Fact>

@@ -69,17 +69,17 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
-        public void WithTwoFactorSignInTheLoginAsksForTheCodeAndEndsWithoutAnEncryptedLoginId()
+        public void WithTwoFactorSignInTheLoginAsksForTheCode()
         {
             Sql("UPDATE SERVERSETTINGS SET TAGVAL = 'TRUE' WHERE TAGNAME = '2FA_ENABLE'");
             try
             {
                 HttpResponseMessage login = Login();
                 Assert.EndsWith("TwoFAVerify.aspx", login.Headers.Location.OriginalString);
-                // the login id is handed on encrypted through the placeholder key, which encrypts nothing: the page
-                // has no login to verify and ends it (to the login page, logged out)
+                // the login id is handed on encrypted: the page reads it back and asks for the code (else it ends the login)
                 string verify = http.GetStringAsync(site.Url + "TwoFAVerify.aspx").Result;
-                Assert.Contains("Closewindow_TWOFA();", verify.Replace("function Closewindow_TWOFA()", ""));
+                Assert.DoesNotContain("Closewindow_TWOFA();", verify.Replace("function Closewindow_TWOFA()", ""));
+                Assert.Contains("VerifyCode();", verify);
             }
             finally { Sql("UPDATE SERVERSETTINGS SET TAGVAL = 'FALSE' WHERE TAGNAME = '2FA_ENABLE'"); }
         }

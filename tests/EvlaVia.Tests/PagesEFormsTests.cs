@@ -29,10 +29,13 @@ namespace EvlaVia.Tests
             string category = Regex.Match(home, "<option[^>]*value=\"(\\d+)\">Leave forms").Groups[1].Value;
             Assert.NotEqual("", category);
             HttpResponseMessage made = Send("eForms/eFormHome.aspx", home, "__EVENTARGUMENT", "NAMEDESC\u2660Leave request\u2660Days off", Cat, category);
-            // on to the designer with the form's id, which the placeholder key leaves empty
-            Assert.Equal("/eForms/Designer.aspx?eid=", made.Headers.Location.OriginalString.Substring(made.Headers.Location.OriginalString.IndexOf("/eForms/")));
+            // on to the designer with the form's id encrypted; the designer's page (WebForm2) reads it back
+            string eid = Regex.Match(made.Headers.Location.OriginalString, "/eForms/Designer.aspx\\?eid=(.+)$").Groups[1].Value;
             string id = (string)Sql("SELECT EFORMID FROM WEBEFORM_MASTER WHERE NAME = 'Leave request'");
             Assert.Matches("^WE\\d{8}$", id);
+            Assert.DoesNotContain(id, eid);
+            Sql("UPDATE WEBEFORM_MASTER SET FORMDATA = 'leave-request-layout' WHERE EFORMID = '" + id + "'");
+            Assert.Contains("leave-request-layout", Get("eForms/WebForm2.aspx?eid=" + eid));
             Assert.Equal(category, Sql("SELECT CATEGORYID FROM WEBEFORM_MASTER WHERE EFORMID = '" + id + "'").ToString());
             string list = WebUtility.HtmlDecode(Get("eForms/eFormHome.aspx"));
             Assert.Contains("data-key=\"" + id + "\"", list);
@@ -55,6 +58,8 @@ namespace EvlaVia.Tests
             Assert.Contains("ReportDesigner.aspx?id=", made.Headers.Location.OriginalString);
             string rid = (string)Sql("SELECT REPORTID FROM WEBEFORM_REPORTS WHERE EFORMID = 'WE00000241'");
             Assert.Matches("^RP\\d{8}$", rid);
+            // the designer reads the report's encrypted id back
+            Assert.Contains("value=\"Claims by month\"", Get("eForms/" + made.Headers.Location.OriginalString.Substring(made.Headers.Location.OriginalString.IndexOf("ReportDesigner.aspx"))));
             string list = WebUtility.HtmlDecode(Get("eForms/Reports.aspx"));
             Assert.Contains("data-key=\"" + rid + "\"", list);
             Assert.Contains("Claims by month", list);

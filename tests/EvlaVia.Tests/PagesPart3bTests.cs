@@ -16,7 +16,7 @@ namespace EvlaVia.Tests
         public void AUserStartsAWorkflowOnADocumentAndActsOnItsStep()
         {
             string page0 = http.GetStringAsync(site.Url + "Default.aspx").Result;
-            Post("Default.aspx", page0, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
+            Post("Default.aspx", page0, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", SiteFixture.AdminPassword }, { "btnLogin", "Login" } });
             http.GetStringAsync(site.Url + "Main.aspx").Wait();   // the explorer opens the workflow library's connection; it starts workflows
             Sql("UPDATE USERMASTER SET FULLNAME = 'Site Administrator' WHERE USERID = 'UR0001'");
             Sql("INSERT INTO WFMASTER (WFID, WFNAME, WFDESC, CREATEDBY, MANAGERS, WATCHERS) VALUES ('WF00000902', 'Review', 'One-step review', 'UR0001', 'UR0001', '')");

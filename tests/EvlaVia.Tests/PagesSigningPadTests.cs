@@ -60,10 +60,10 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
-        public void AUserSetsUpTheAuthenticatorAppWithItsFirstCodeAndTheSecretIsStoredThroughThePlaceholderKey()
+        public void AUserSetsUpTheAuthenticatorAppWithItsFirstCodeAndTheSignInTakesTheAppsCodeFromThen()
         {
             string login = http.GetStringAsync(site.Url + "Default.aspx").Result;
-            var form = new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" }, { "__EVENTTARGET", "" },
+            var form = new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", SiteFixture.AdminPassword }, { "btnLogin", "Login" }, { "__EVENTTARGET", "" },
                 { "__VIEWSTATE", WebUtility.HtmlDecode(Regex.Match(login, "id=\"__VIEWSTATE\" value=\"([^\"]*)\"").Groups[1].Value) } };
             http.PostAsync(site.Url + "Default.aspx", new FormUrlEncodedContent(form)).Wait();
             string page = http.GetStringAsync(site.Url + "TwoFAAuthApp.aspx").Result;
@@ -73,9 +73,18 @@ namespace EvlaVia.Tests
             Sql("UPDATE USERMASTER SET TWOFACODE = 'before' WHERE USERID = 'UR0001'");
             Assert.Equal("false", Call("TwoFAAuthApp.aspx/VerifyCode", "{\"scrt\":\"" + secret + "\",\"vcode\":\"" + Totp(secret, System.DateTime.UtcNow.AddMinutes(10)) + "\"}"));
             Assert.Equal("true", Call("TwoFAAuthApp.aspx/VerifyCode", "{\"scrt\":\"" + secret + "\",\"vcode\":\"" + Totp(secret, System.DateTime.UtcNow) + "\"}"));
-            // saved for the signed-in user, encrypted through the placeholder key, which encrypts nothing: stored empty
+            // saved for the signed-in user, encrypted; with two-factor sign-in on, the code page reads it back
             Assert.Equal("true", Call("TwoFAAuthApp.aspx/SaveTwoFA", "{\"secret\":\"" + secret + "\"}"));
-            Assert.Equal("", Sql("SELECT TWOFACODE FROM USERMASTER WHERE USERID = 'UR0001'"));
+            Assert.DoesNotContain(secret, (string)Sql("SELECT TWOFACODE FROM USERMASTER WHERE USERID = 'UR0001'"));
+            Sql("UPDATE SERVERSETTINGS SET TAGVAL = 'TRUE' WHERE TAGNAME = '2FA_ENABLE'");
+            try
+            {
+                Assert.EndsWith("TwoFAVerify.aspx", Login().Headers.Location.OriginalString);
+                string verify = Get("TwoFAVerify.aspx");
+                Assert.Contains("Verification failed", Send("TwoFAVerify.aspx", verify, "__EVENTARGUMENT", "VerifyCode##000000##false").Content.ReadAsStringAsync().Result);
+                Assert.EndsWith("Default.aspx", Send("TwoFAVerify.aspx", verify, "__EVENTARGUMENT", "VerifyCode##" + Totp(secret, System.DateTime.UtcNow) + "##false").Headers.Location.OriginalString);
+            }
+            finally { Sql("UPDATE SERVERSETTINGS SET TAGVAL = 'FALSE' WHERE TAGNAME = '2FA_ENABLE'"); }
         }
     }
 }

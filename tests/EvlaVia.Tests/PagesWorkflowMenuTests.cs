@@ -19,7 +19,7 @@ namespace EvlaVia.Tests
         public void ADocumentsWorkflowMenuOffersItsWorkflowsThenItsStepsActions()
         {
             string page0 = http.GetStringAsync(site.Url + "Default.aspx").Result;
-            Post("Default.aspx", page0, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", "x" }, { "btnLogin", "Login" } });
+            Post("Default.aspx", page0, new Dictionary<string, string> { { "txtUserName", "ADMIN" }, { "txtPassword", SiteFixture.AdminPassword }, { "btnLogin", "Login" } });
             string main = http.GetStringAsync(site.Url + "Main.aspx").Result;
             var upload = new MultipartFormDataContent();
             upload.Add(new ByteArrayContent(Encoding.UTF8.GetBytes("terms")), "file", "terms.txt");

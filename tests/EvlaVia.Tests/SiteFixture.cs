@@ -9,10 +9,12 @@ using Xunit;
 namespace EvlaVia.Tests
 {
     /// <summary>Deploys and starts the site on free ports through scripts/website.sh (its own SQL Server stand-in and
-    /// data folder), then adds the rows the tests read: a user with a stored password, a cabinet with a file ("hello"),
-    /// and the test hook ApiToken.ashx. The administrator's web access is a new database's own (DEFAULTEFORMS.sql).</summary>
+    /// data folder), then adds the rows the tests read: a user with the administrator's stored password, a cabinet with a
+    /// file ("hello"), and the test hook ApiToken.ashx. The administrator's web access is a new database's own
+    /// (DEFAULTEFORMS.sql); his password is AdminPassword, stored by the setup script encrypted as setup stores it.</summary>
     public sealed class SiteFixture : IDisposable
     {
+        public const string AdminPassword = "admin";
         public readonly string Url;
         readonly string root, site, data;
         readonly int sqlPort, port;
@@ -34,7 +36,7 @@ namespace EvlaVia.Tests
             {
                 c.Open();
                 foreach (string sql in new[] {
-                    "INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) VALUES ('UR0002', 'CLERK', 'stored-password', 'N', 1, 0, 0, 0, 1)",
+                    "INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR0002', 'CLERK', PASSWARD, 'N', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'",
                     "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERDESC, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('FD00000001', 'Contracts', 'Cabinet of contracts', '0', GETDATE(), GETDATE(), 'UR0001', 1, 1, 'N')",
                     "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000001', 'offer.txt', 'Offer', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x68656C6C6F, 'N')",
                     // the administrator's search options (the row 015's database update writes for each user)
@@ -63,6 +65,7 @@ namespace EvlaVia.Tests
             psi.EnvironmentVariables["SQLSTANDIN_PORT"] = sqlPort.ToString();
             psi.EnvironmentVariables["SQLSTANDIN_DATA"] = data;
             psi.EnvironmentVariables["MONO_REGISTRY_PATH"] = data + "-registry";
+            psi.EnvironmentVariables["DVSB_ADMINPWD"] = AdminPassword;
             using (var p = Process.Start(psi))
             {
                 string output = p.StandardOutput.ReadToEnd() + p.StandardError.ReadToEnd();

@@ -79,7 +79,7 @@ namespace EvlaVia.Tests
             return http.PostAsync(site.Url + page, form).Result.Content.ReadAsStringAsync().Result.Trim();
         }
 
-        protected HttpResponseMessage Login(string user = "ADMIN", string password = "x") =>
+        protected HttpResponseMessage Login(string user = "ADMIN", string password = SiteFixture.AdminPassword) =>
             Send("Default.aspx", Get("Default.aspx"), "txtUserName", user, "txtPassword", password, "btnLogin", "Login");
 
         /// <summary>ADMIN logged in, the explorer opened (it opens the libraries' connections, as the program does).</summary>
@@ -89,7 +89,7 @@ namespace EvlaVia.Tests
         protected HttpClient Session(string user)
         {
             var c = Client(new CookieContainer());
-            Send(c, "Default.aspx", c.GetStringAsync(site.Url + "Default.aspx").Result, Pairs(new[] { "txtUserName", user, "txtPassword", "x", "btnLogin", "Login" }));
+            Send(c, "Default.aspx", c.GetStringAsync(site.Url + "Default.aspx").Result, Pairs(new[] { "txtUserName", user, "txtPassword", SiteFixture.AdminPassword, "btnLogin", "Login" }));
             return c;
         }
     }

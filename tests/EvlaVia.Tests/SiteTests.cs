@@ -15,8 +15,8 @@ namespace EvlaVia.Tests
         [Fact]
         public void LoginRefusesAWrongPasswordWithTheCodesMessage()
         {
-            // CLERK's stored password is not what the typed one encrypts to, so he stays on the login page
-            HttpResponseMessage r = Login("CLERK", "wrong");
+            // the typed password encrypts to another text than the one setup stored, so he stays on the login page
+            HttpResponseMessage r = Login("ADMIN", "wrong");
             Assert.Equal(HttpStatusCode.OK, r.StatusCode);
             Assert.Contains("Invalid user name or password.", WebUtility.HtmlDecode(r.Content.ReadAsStringAsync().Result));
             Assert.Contains("Invalid user name or password.", WebUtility.HtmlDecode(Login("NOBODY", "x").Content.ReadAsStringAsync().Result));
@@ -25,7 +25,7 @@ namespace EvlaVia.Tests
         [Fact]
         public void AdminLogsInAndTheExplorerListsCabinetsAndFiles()
         {
-            HttpResponseMessage r = Login("ADMIN", "x");
+            HttpResponseMessage r = Login("ADMIN", SiteFixture.AdminPassword);
             Assert.Equal(HttpStatusCode.Found, r.StatusCode);
             Assert.EndsWith("Main.aspx", r.Headers.Location.ToString());
             string main = http.GetStringAsync(site.Url + "Main.aspx").Result;

@@ -18,7 +18,7 @@ Public Class EditorsUsersProfilesTests
         Connect(fx)
         ' The administrator as setup leaves it.
         If CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM USERMASTER WHERE USERID='UR0001'")) = 0 Then
-            SqlServerFixture.Scalar("INSERT INTO USERMASTER (USERID,USERNAME,DELFLAG,ACTIVE,AUTHENTICATION,USERTYPE,READONLYUSER,PASSWARD) VALUES ('UR0001','ADMIN','1',1,0,0,0,'')")
+            SqlServerFixture.Scalar("INSERT INTO USERMASTER (USERID,USERNAME,DELFLAG,ACTIVE,AUTHENTICATION,USERTYPE,READONLYUSER,PASSWARD) VALUES ('UR0001','ADMIN','1',1,0,0,0,@p0)", GalbeRio.ModMain.EncryptString("admin", "1m22vvv5"))
         End If
         If CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM GROUPMASTER WHERE GROUPID='GR0001'")) = 0 Then
             SqlServerFixture.Scalar("INSERT INTO GROUPMASTER (GROUPID,GROUPNAME) VALUES ('GR0001','Administrators')")

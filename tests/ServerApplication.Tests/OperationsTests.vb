@@ -19,7 +19,7 @@ Public Class OperationsTests
         Using c As New SqlConnection(SqlServerFixture.ConnectionString)
             c.Open()
             SqlServerFixture.Exec(c, "DELETE FROM USERMASTER WHERE USERID IN ('UR0001','UR0002'); DELETE FROM USERGROUP WHERE USERID IN ('UR0001','UR0002'); DELETE FROM CONTAINER; DELETE FROM PROFILE; DELETE FROM FOLDERSTRUCTURE; DELETE FROM AUDITEVENT")
-            SqlServerFixture.Exec(c, "INSERT INTO USERMASTER (USERID,USERNAME,DELFLAG,ACTIVE,AUTHENTICATION,PASSWARD) VALUES ('UR0001','ADMIN','1',1,0,''),('UR0002','mia','1',1,0,'')")
+            SqlServerFixture.Exec(c, "INSERT INTO USERMASTER (USERID,USERNAME,DELFLAG,ACTIVE,AUTHENTICATION,PASSWARD) VALUES ('UR0001','ADMIN','1',1,0,@p0),('UR0002','mia','1',1,0,@p0)", GalbeRio.ModMain.EncryptString("admin", "1m22vvv5"))
             SqlServerFixture.Exec(c, "INSERT INTO USERGROUP (GROUPID,USERID) VALUES ('GR0001','UR0001')")
         End Using
         For Each v As String() In {({"OCRService", "False"}), ({"OCRPDFImports", "False"}), ({"OCRVerNot", "False"}), ({"OCRRunMode", "1"}), ({"TifftoPdf", "False"})}
@@ -83,7 +83,7 @@ Public Class OperationsTests
         Using b As New Boxes
             b.On(Of frmLogin)(Sub(l)
                                   C(Of TextEdit)(l, "txtUserName").Text = "admin"
-                                  C(Of TextEdit)(l, "txtPasswd").Text = "x"
+                                  C(Of TextEdit)(l, "txtPasswd").Text = "admin"
                                   C(Of SimpleButton)(l, "btnConnect").PerformClick()
                               End Sub)
             P(Of DevExpress.XtraBars.BarButtonItem)(f, "popLogOutIn").PerformClick()

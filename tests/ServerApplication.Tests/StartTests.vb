@@ -53,23 +53,23 @@ Public Class StartTests
         Seed()
     End Sub
 
-    ' The admin as setup leaves it (in GR0001, its password as the placeholder key gives it) and a user outside the
-    ' admin group.
+    ' The admin as setup leaves it (in GR0001, its password "admin" as frmSetup encrypts Adminpwd and setupStatus copies
+    ' it) and a user outside the admin group.
     Private Shared Sub Seed()
         Using c As New SqlConnection(SqlServerFixture.ConnectionString)
             c.Open()
             SqlServerFixture.Exec(c, "DELETE FROM USERMASTER WHERE USERID IN ('UR0001','UR0009'); DELETE FROM USERGROUP WHERE USERID='UR0001'")
-            SqlServerFixture.Exec(c, "INSERT INTO USERMASTER (USERID,USERNAME,DELFLAG,ACTIVE,AUTHENTICATION,PASSWARD) VALUES ('UR0001','ADMIN','1',1,0,@p0),('UR0009','mia','1',1,0,@p0)", "")
+            SqlServerFixture.Exec(c, "INSERT INTO USERMASTER (USERID,USERNAME,DELFLAG,ACTIVE,AUTHENTICATION,PASSWARD) VALUES ('UR0001','ADMIN','1',1,0,@p0),('UR0009','mia','1',1,0,@p0)", GalbeRio.ModMain.EncryptString("admin", "1m22vvv5"))
             SqlServerFixture.Exec(c, "INSERT INTO USERGROUP (GROUPID,USERID) VALUES ('GR0001','UR0001')")
         End Using
     End Sub
 
-    Private Shared Function Login(ByVal user As String) As Tuple(Of DialogResult, List(Of String))
+    Private Shared Function Login(ByVal user As String, Optional ByVal password As String = "admin") As Tuple(Of DialogResult, List(Of String))
         Seed()
         Dim f As New frmLogin
         f.Show()
         Boxes.Find(Of TextEdit)(f, "txtUserName").Text = user
-        Boxes.Find(Of TextEdit)(f, "txtPasswd").Text = "anything"
+        Boxes.Find(Of TextEdit)(f, "txtPasswd").Text = password
         Dim b As New Boxes
         Boxes.Find(Of SimpleButton)(f, "btnConnect").PerformClick()
         b.Dispose()
@@ -82,6 +82,8 @@ Public Class StartTests
     Public Sub LoginTakesTheAdminAndRefusesOthers()
         Assert.Equal(DialogResult.OK, Login("admin").Item1)
         Assert.Equal("UR0001", M("strUserId"))
+        Dim wrong = Login("admin", "anything")
+        Assert.Equal({DialogResult.None.ToString, Message("UL1")}, {wrong.Item1.ToString, wrong.Item2.Single})
         Dim unknown = Login("nobody")
         Assert.Equal({DialogResult.None.ToString, Message("UL1")}, {unknown.Item1.ToString, unknown.Item2.Single})
         Dim notAdmin = Login("mia")

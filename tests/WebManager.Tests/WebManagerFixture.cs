@@ -14,7 +14,8 @@ namespace WebManager.Tests
 {
     /// <summary>Deploys the web client through scripts/website.sh on free ports (its own SQL Server stand-in and data
     /// folder) and stops it again: the site folder is then the one the IIS stand-in runs. The web manager's Web.config
-    /// is the deployed site's, beside brareRel.exe; rows: the administrator's password, a web user logged in, a share.</summary>
+    /// is the deployed site's, beside brareRel.exe; rows: a web user logged in, a share. The administrator's password is
+    /// AdminPassword, stored by the setup script as setup stores it.</summary>
     public sealed class WebManagerFixture : IDisposable
     {
         public readonly string Site, AppDir, State;
@@ -22,6 +23,7 @@ namespace WebManager.Tests
         readonly string root, data;
         readonly int sqlPort;
         public readonly string ConnectionString;
+        public const string AdminPassword = "admin";
 
         public static int FreePort() { var l = new TcpListener(IPAddress.Loopback, 0); l.Start(); int p = ((IPEndPoint)l.LocalEndpoint).Port; l.Stop(); return p; }
 
@@ -41,7 +43,6 @@ namespace WebManager.Tests
             Run("start");
             Run("stop");
             ConnectionString = "Data Source=127.0.0.1," + sqlPort + ";Initial Catalog=DVSB;User ID=DVSBSA;Password=x;Encrypt=True;TrustServerCertificate=True";
-            Exec("UPDATE USERMASTER SET PASSWARD = @p0 WHERE USERID = 'UR0001'", GalbeRio.ModMain.EncryptString("secret"));
             Exec("INSERT INTO USERMASTER (USERID, USERNAME, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, LOGINFROM) VALUES ('UR0002', 'CLERK', '1', 1, 0, 0, 1, '2')");
             Exec("INSERT INTO USERLOGMASTER (USERID, USERNAME, HOSTNAME, IPADDRESS, RESULT) VALUES ('UR0002', 'CLERK', 'pc1', '127.0.0.1', 'Success')");
             Exec("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERDESC, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('FD00000001', 'Contracts', 'Cabinet of contracts', '0', GETDATE(), GETDATE(), 'UR0001', 1, 1, 'N')");
@@ -80,6 +81,7 @@ namespace WebManager.Tests
             psi.EnvironmentVariables["EVLAVIA_SITE"] = Site;
             psi.EnvironmentVariables["SQLSTANDIN_PORT"] = sqlPort.ToString();
             psi.EnvironmentVariables["SQLSTANDIN_DATA"] = data;
+            psi.EnvironmentVariables["DVSB_ADMINPWD"] = AdminPassword;
             using (var p = Process.Start(psi))
             {
                 string output = p.StandardOutput.ReadToEnd() + p.StandardError.ReadToEnd();

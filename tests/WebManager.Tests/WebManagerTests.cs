@@ -56,18 +56,23 @@ namespace WebManager.Tests
             object remPass = key.GetValue("RemPass"), userId = key.GetValue("UserID");
             key.SetValue("RemPass", "False");
             int tabs = -1;
+            var texts = new System.Collections.Generic.List<string>();
             try
             {
             using (var b = new Boxes())
             {
+                // a wrong password is refused, the one setup stored taken
                 b.On("frmLogin", f =>
                 {
                     R.Get<DevExpress.XtraEditors.TextEdit>(f, "txtUserName").Text = "ADMIN";
                     R.Get<DevExpress.XtraEditors.TextEdit>(f, "txtPassword").Text = "secret";
                     R.Call(f, "btnOK_Click", f, EventArgs.Empty);
+                    R.Get<DevExpress.XtraEditors.TextEdit>(f, "txtPassword").Text = WebManagerFixture.AdminPassword;
+                    R.Call(f, "btnOK_Click", f, EventArgs.Empty);
                 });
                 b.On("frmWebManager", f => tabs = R.Get<DevExpress.XtraTab.XtraTabControl>(f, "tcMain").TabPages.Count);
                 Main();
+                texts = b.Texts;
             }
             }
             finally
@@ -76,6 +81,7 @@ namespace WebManager.Tests
                 foreach (var v in new[] { Tuple.Create("RemPass", remPass), Tuple.Create("UserID", userId) })
                     if (v.Item2 == null) key.DeleteValue(v.Item1, false); else key.SetValue(v.Item1, v.Item2);
             }
+            Assert.Equal(new[] { R.Program.GetMethod("Message").Invoke(null, new object[] { "UL1" }).ToString() }, texts);
             Assert.Equal("UR0001", R.Static("strUserId"));
             Assert.Equal(7, tabs);
         }
