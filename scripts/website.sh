@@ -42,6 +42,9 @@ mkdir -p "$site/SignRequest" && cp "$src"/SignRequest/*.aspx "$src"/SignRequest/
 mkdir -p "$site/web_Digi_Sign" && cp "$src"/web_Digi_Sign/*.aspx "$site/web_Digi_Sign/"
 cp -r "$src/App_Themes" "$src/images" "$src/css" "$src/js" "$site/"
 sed -i "s/Data Source=127.0.0.1,[0-9]*;/Data Source=127.0.0.1,${SQLSTANDIN_PORT:-14333};/; s/Initial Catalog=DVSB;/Initial Catalog=${DVSB_DB:-DVSB};/" "$site/Web.config"
+# the DVSBSA password (scripts/sqlserver.sh's DVSB_SAPWD) as 017's installer writes it: encrypted through GalbeRio
+pw="$(cd "$root/004_GalbeRio/src/bin/Debug/net48" && DVSB_SAPWD="${DVSB_SAPWD:-standin}" csharp -r:GalbeRio.dll -e 'System.Console.Write(GalbeRio.ModMain.EncryptString(System.Environment.GetEnvironmentVariable("DVSB_SAPWD"), "1m22vvv5"))')"
+sed -i "s|;Password=\"|;Password=$pw\"|" "$site/Web.config"
 
 # under Xvfb: the shared libraries (GalbeRio, JalraVex) are Windows Forms projects whose start needs a display
 MONO_IOMAP=all setsid nohup xvfb-run -a fastcgi-mono-server4 /applications=/:"$site" /socket=tcp:127.0.0.1:$fcgi >"$site.log" 2>&1 &

@@ -59,7 +59,7 @@ Module mainMod
 
                 dr = dtEmailsettings.Select("TAGNAME ='SMTPPWD'")
                 Dim strEncPwd As String = dr(0).Item("TAGVAL").ToString
-                SMTPSettings.Pwd = GalbeRio.ModMain.DecryptString(strEncPwd, "", False)
+                SMTPSettings.Pwd = If(strEncPwd = "", "", GalbeRio.ModMain.DecryptString(strEncPwd, "", False))
 
                 dr = dtEmailsettings.Select("TAGNAME ='ENABLEDSSL'")
                 ' The text must read True or False. Any other value throws a FormatException and
@@ -98,11 +98,11 @@ Module mainMod
 
                 dr = dtEmailsettings.Select("TAGNAME='APPCLIENTID'")
                 Dim strEncClientId As String = dr(0).Item("TAGVAL").ToString
-                SMTPSettings.AppClientID = GalbeRio.ModMain.DecryptString(strEncClientId, "", False)
+                SMTPSettings.AppClientID = If(strEncClientId = "", "", GalbeRio.ModMain.DecryptString(strEncClientId, "", False))
 
                 dr = dtEmailsettings.Select("TAGNAME='APPCLIENTPSWD'")
                 Dim strEncClientPswd As String = dr(0).Item("TAGVAL").ToString
-                SMTPSettings.AppClientPswd = GalbeRio.ModMain.DecryptString(strEncClientPswd, "", False)
+                SMTPSettings.AppClientPswd = If(strEncClientPswd = "", "", GalbeRio.ModMain.DecryptString(strEncClientPswd, "", False))
 
                 ' The timer is rescheduled only when the stored frequency changes. Change(0, …)
                 ' fires at once and restarts the period; for example, "10" gives 600,000 ms.

@@ -262,11 +262,11 @@ Public Module EmailSetup_AlertModule
                 SMTPSettings.OAuth2Connected = dr(0)("TAGVAL").ToString
 
                 dr = dtServerSettings.Select("TAGNAME='APPCLIENTID'")
-                ' Unlike SMTPPWD, these values go through DecryptString even when empty.
-                SMTPSettings.AppClientID = DecryptString(dr(0)("TAGVAL").ToString, "", False)
+                ' As for SMTPPWD, an empty stored value stays empty and is not passed to DecryptString.
+                SMTPSettings.AppClientID = If(dr(0)("TAGVAL").ToString = "", "", DecryptString(dr(0)("TAGVAL").ToString, "", False))
 
                 dr = dtServerSettings.Select("TAGNAME='APPCLIENTPSWD'")
-                SMTPSettings.AppClientPswd = DecryptString(dr(0)("TAGVAL").ToString, "", False)
+                SMTPSettings.AppClientPswd = If(dr(0)("TAGVAL").ToString = "", "", DecryptString(dr(0)("TAGVAL").ToString, "", False))
             End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then

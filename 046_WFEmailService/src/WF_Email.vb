@@ -197,7 +197,7 @@ Public Class WF_Email
                 SMTPSettings.SMTPHost = dtMelranex.Select("TAGNAME ='SMTPHOST'")(0)("TAGVAL").ToString()
                 SMTPSettings.PortNo = dtMelranex.Select("TAGNAME ='SMTPPORTNO'")(0)("TAGVAL").ToString()
                 SMTPSettings.UserName = dtMelranex.Select("TAGNAME ='SMTPUSERNAME'")(0)("TAGVAL").ToString()
-                SMTPSettings.Pwd = DecryptString(dtMelranex.Select("TAGNAME ='SMTPPWD'")(0)("TAGVAL").ToString(), "", False)
+                SMTPSettings.Pwd = If(dtMelranex.Select("TAGNAME ='SMTPPWD'")(0)("TAGVAL").ToString() = "", "", DecryptString(dtMelranex.Select("TAGNAME ='SMTPPWD'")(0)("TAGVAL").ToString(), "", False))
                 SMTPSettings.EnabledSSL = Convert.ToBoolean(dtMelranex.Select("TAGNAME ='ENABLEDSSL'")(0)("TAGVAL"))
 
                 SMTPSettings.SenderEmail = dtMelranex.Select("TAGNAME ='SENDEREMAIL'")(0)("TAGVAL").ToString()
@@ -212,8 +212,8 @@ Public Class WF_Email
                 SMTPSettings.MailServerType = Convert.ToInt16(dtMelranex.Select("TAGNAME ='MAILSERVERTYPE'")(0)("TAGVAL"))
                 SMTPSettings.OAuth2Data = dtMelranex.Select("TAGNAME ='OAUTH2DATA'")(0)("TAGVAL").ToString()
                 SMTPSettings.OAuth2Connected = CBool(dtMelranex.Select("TAGNAME ='OAUTH2CONNECTED'")(0)("TAGVAL").ToString())
-                SMTPSettings.AppClientID = GalbeRio.ModMain.DecryptString(dtMelranex.Select("TAGNAME='APPCLIENTID'")(0)("TAGVAL").ToString(), "", False)
-                SMTPSettings.AppClientPswd = GalbeRio.ModMain.DecryptString(dtMelranex.Select("TAGNAME='APPCLIENTPSWD'")(0)("TAGVAL").ToString(), "", False)
+                SMTPSettings.AppClientID = If(dtMelranex.Select("TAGNAME='APPCLIENTID'")(0)("TAGVAL").ToString() = "", "", GalbeRio.ModMain.DecryptString(dtMelranex.Select("TAGNAME='APPCLIENTID'")(0)("TAGVAL").ToString(), "", False))
+                SMTPSettings.AppClientPswd = If(dtMelranex.Select("TAGNAME='APPCLIENTPSWD'")(0)("TAGVAL").ToString() = "", "", GalbeRio.ModMain.DecryptString(dtMelranex.Select("TAGNAME='APPCLIENTPSWD'")(0)("TAGVAL").ToString(), "", False))
 
             End If
         Catch ex As Exception

@@ -84,6 +84,8 @@ namespace WebManager.Tests
             Assert.Equal(new[] { R.Program.GetMethod("Message").Invoke(null, new object[] { "UL1" }).ToString() }, texts);
             Assert.Equal("UR0001", R.Static("strUserId"));
             Assert.Equal(7, tabs);
+            // the database password Web.config holds encrypted (as the installer writes it) is read back
+            Assert.EndsWith(";Password=standin", (string)R.Static("ConnectionString"));
         }
 
         [Fact]

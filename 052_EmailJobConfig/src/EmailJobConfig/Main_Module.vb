@@ -468,10 +468,10 @@ Public Module Main_Module
                 SMTPSettings.OAuth2Connected = dr(0).Item("TAGVAL").ToString()
 
                 dr = dt.Select("TAGNAME='APPCLIENTID'")
-                SMTPSettings.AppClientID = DecryptString(dr(0).Item("TAGVAL").ToString(), "", False)
+                SMTPSettings.AppClientID = If(dr(0).Item("TAGVAL").ToString() = "", "", DecryptString(dr(0).Item("TAGVAL").ToString(), "", False))
 
                 dr = dt.Select("TAGNAME='APPCLIENTPSWD'")
-                SMTPSettings.AppClientPswd = DecryptString(dr(0).Item("TAGVAL").ToString(), "", False)
+                SMTPSettings.AppClientPswd = If(dr(0).Item("TAGVAL").ToString() = "", "", DecryptString(dr(0).Item("TAGVAL").ToString(), "", False))
                 'Ends here
             End If
         Catch ex As Exception
