@@ -169,7 +169,7 @@ Public Class DVUserTests
         End Using
     End Function
 
-    ' A new user's password is encrypted with the placeholder key, so adding stops there; editing keeps the password.
+    ' Editing a user keeps his password.
     <Fact>
     Public Sub UserIsEditedAndPutInAGroup()
         Dim c As DVUserControl = UserDialog(2, "UR0002", 0)

@@ -54,8 +54,54 @@ Public Class EditorsUsersProfilesTests
                End Sub
     End Function
 
-    ' A new user's password goes through the placeholder key, so users are added here as the directory
-    ' dialog adds them (no password), then edited in the user dialog and deleted.
+    ' The Server Manager's login with a password: the dialog that closes when it is taken gives OK and shows no message.
+    Private Shared Function LogsIn(ByVal name As String, ByVal pwd As String) As Boolean
+        Dim l As New frmLogin
+        l.Show()
+        Fill(l, "txtUserName", name, "txtPasswd", pwd)
+        Using b As New Boxes
+            Boxes.Find(Of SimpleButton)(l, "btnConnect").PerformClick()
+            b.Dispose()
+            LogsIn = l.DialogResult = DialogResult.OK AndAlso b.Texts.Count = 0
+        End Using
+        l.Dispose()
+    End Function
+
+    ' A user added in the user dialog, in the administrators' group, with a password: the Server Manager's login
+    ' takes it and refuses another; the password changed from his dialog is taken from then on.
+    <Fact>
+    Public Sub ANewUsersPasswordAndItsChangeAreTakenByTheLogin()
+        M("strNoOfUsers") = 100 : M("strNoOfUsers_ReadOnly") = 100
+        Dim name As String = "u" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim f As frmServer = Open("frmServer_trvLeft_Node4")
+        Using b As New Boxes(DialogResult.Yes)
+            b.On(Of FrmDVnewuser)(Sub(d)
+                                      Dim groups As CheckedListBoxControl = Boxes.Find(Of CheckedListBoxControl)(d, "chkGroups")
+                                      For i As Integer = 0 To groups.ItemCount - 1
+                                          If groups.Items(i).Value.ToString = "GR0001" Then groups.SetItemChecked(i, True)
+                                      Next
+                                      UserDialog(name, "New User")(d)
+                                  End Sub)
+            Click(f, "cmdAddUser", b)
+            Assert.False(LogsIn(name, "Secret#2026y"))
+            Assert.True(LogsIn(name, "Secret#2026x"))
+            b.On(Of FrmDVnewuser)(Sub(d)
+                                      Boxes.Find(Of SimpleButton)(d, "cmdChangePwd").PerformClick()
+                                      d.Close()
+                                  End Sub)
+            b.On(Of DVUser.FrmChangePassword)(Sub(d)
+                                                  Fill(d, "txtNew", "Secret#2026z", "txtCon", "Secret#2026z")
+                                                  Boxes.Find(Of SimpleButton)(d, "cmdOk").PerformClick()
+                                              End Sub)
+            Focus(View(f, "gdUsers"), "USERNAME", name)
+            Click(f, "cmdEditUser", b)
+        End Using
+        f.Dispose()
+        Assert.False(LogsIn(name, "Secret#2026x"))
+        Assert.True(LogsIn(name, "Secret#2026z"))
+    End Sub
+
+    ' Users are added here as the directory dialog adds them (no password), then edited in the user dialog and deleted.
     <Fact>
     Public Sub UsersAndGroupsAreAddedEditedAndDeleted()
         M("strNoOfUsers") = 100 : M("strNoOfUsers_ReadOnly") = 100
