@@ -286,6 +286,7 @@ Public Class EditorsUsersProfilesTests
 
     ' An e-mail capture job with one rule (capture all, the mail filed as PDF in a top folder), added, edited and
     ' deleted from the E-mail Capture tab. The mailbox is not reached: Next is enabled as a verified mailbox leaves it.
+    ' Its password is stored encrypted and shown again when the job is edited.
     <Fact>
     Public Sub EmailCaptureJobsAreAddedEditedAndDeleted()
         Dim name As String = "e" & Guid.NewGuid.ToString("N").Substring(0, 8)
@@ -306,7 +307,8 @@ Public Class EditorsUsersProfilesTests
                                           End Sub)
             b.On(Of frmEmailCapture)(Sub(d)
                                          Fill(d, "txtEmailName", name, "txtServer", "127.0.0.1", "txtUserName", "capture@example.org")
-                                         Boxes.Find(Of LookUpEdit)(d, "lkpMailServer").EditValue = 2
+                                         Boxes.Find(Of LookUpEdit)(d, "lkpMailServer").EditValue = 1
+                                         Fill(d, "txtPassword", "capture-secret")
                                          ' the mailbox's folders, as Verify lists them
                                          Dim folders As ComboBoxEdit = Boxes.Find(Of ComboBoxEdit)(d, "cmbFolder")
                                          folders.Properties.Items.Add("INBOX")
@@ -331,6 +333,7 @@ Public Class EditorsUsersProfilesTests
             b.On(Of frmEmailCapture)(Sub(d)
                                          Assert.Equal(name, Boxes.Find(Of TextEdit)(d, "txtEmailName").Text)
                                          Assert.Equal(1, View(d, "gdRulesList").RowCount)
+                                         Assert.Equal("capture-secret", Boxes.Find(Of TextEdit)(d, "txtPassword").Text)
                                          Fill(d, "txtEmailDescription", "edited")
                                          Boxes.Find(Of SimpleButton)(d, "btnNext1").Enabled = True
                                          Boxes.Find(Of SimpleButton)(d, "btnNext1").PerformClick()

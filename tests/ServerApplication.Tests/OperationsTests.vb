@@ -254,7 +254,8 @@ Public Class OperationsTests
         f.Dispose()
     End Sub
 
-    ' 8/9. Others: an Office option is stored for the clients; the Proxy Setting tab hosts its control.
+    ' 8/9. Others: an Office option is stored for the clients; the Proxy Setting tab hosts its control, whose password
+    ' is stored encrypted and shown again when the settings are opened next.
     <Fact>
     Public Sub OthersOptionsAreStoredAndProxyTabHostsItsControl()
         Dim f As frmServer = Open()
@@ -263,6 +264,18 @@ Public Class OperationsTests
         Assert.Equal(C(Of CheckEdit)(f, "chkMsofficeSaveOverride").Checked.ToString.ToUpper, CStr(SqlServerFixture.Scalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='MSOFFICESAVEOVERRIDE'")))
         C(Of DevExpress.XtraTab.XtraTabControl)(f, "tcServer").SelectedTabPage = P(Of DevExpress.XtraTab.XtraTabPage)(f, "tpProxySetting")
         Assert.IsType(Of ucProxySettings)(P(Of Control)(f, "tpProxySetting").Controls.Cast(Of Control).Single)
+        For Each v As String In {"PxSetting", "PxIP", "PxPort", "PxUser", "PxPwd"}
+            fx.SetRegistry(Registry.LocalMachine, ServerKey, v, "")
+        Next
+        Dim proxy As Control = P(Of Control)(f, "tpProxySetting").Controls(0)
+        C(Of TextEdit)(proxy, "txtPassword").Text = "proxy-secret"
+        C(Of Button)(proxy, "cmdOk").PerformClick()
+        Assert.NotEqual("proxy-secret", CStr(Registry.LocalMachine.OpenSubKey(ServerKey).GetValue("PxPwd")))
+        Using again As New Form
+            again.Controls.Add(New ucProxySettings)
+            again.Show()
+            Assert.Equal("proxy-secret", C(Of TextEdit)(again, "txtPassword").Text)
+        End Using
         ' A theme picked in the list is kept for the next start.
         fx.SetRegistry(Registry.LocalMachine, ServerKey, "Skin", "")
         Dim themes As PopupContainerEdit = C(Of PopupContainerEdit)(f, "popUpConThemes")
