@@ -62,12 +62,16 @@ namespace EvlaVia.Tests
             Assert.Contains("The licence allows no more users of this kind.", saved);
         }
         [Fact]
-        public void ChangePasswordRefusesAMismatchAndAWeakPassword()
+        public void ChangePasswordRefusesAMismatchAndAWeakPasswordAndTheLoginTakesTheNewOne()
         {
-            Login();
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR0096', 'CHANGER', PASSWARD, '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            Login("CHANGER");
             string form = http.GetStringAsync(site.Url + "Change_Password.aspx").Result;
             Assert.Contains("The new password and its confirmation do not match.", Post("Change_Password.aspx", form, new Dictionary<string, string> { { "txtNewPwd", "Secret#12345" }, { "txtConfirmPwd", "Other#12345" }, { "btnOk", "OK" } }));
             Assert.Contains("The password is not strong enough.", Post("Change_Password.aspx", form, new Dictionary<string, string> { { "txtNewPwd", "abc" }, { "txtConfirmPwd", "abc" }, { "btnOk", "OK" } }));
+            Post("Change_Password.aspx", form, new Dictionary<string, string> { { "txtNewPwd", "Secret#12345" }, { "txtConfirmPwd", "Secret#12345" }, { "btnOk", "OK" } });
+            Assert.DoesNotContain("Main.aspx", Send(Client(new System.Net.CookieContainer()), "Default.aspx", Get("Default.aspx"), new Dictionary<string, string> { { "txtUserName", "CHANGER" }, { "txtPassword", SiteFixture.AdminPassword }, { "btnLogin", "Login" } }).Headers.Location?.OriginalString ?? "");
+            Assert.EndsWith("Main.aspx", Send(Client(new System.Net.CookieContainer()), "Default.aspx", Get("Default.aspx"), new Dictionary<string, string> { { "txtUserName", "CHANGER" }, { "txtPassword", "Secret#12345" }, { "btnLogin", "Login" } }).Headers.Location.OriginalString);
         }
 
         [Fact]

@@ -40,11 +40,17 @@ Public Class BusinessLayerTests
     End Sub
 
     <Fact>
-    Public Sub SignRequestStopsAtThePlaceholderKey()
-        ' The password is encrypted with a key that is a placeholder here, so the request is not sent.
-        Dim m As New SignRequestMaster With {.UserID = "UR0001", .Message = "Sign"}
-        Assert.False(m.CreateNewSignRequest("TOKSIGN1"))
-        Assert.Equal(0, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM SIGNREQUEST_MASTER")))
+    Public Sub SignRequestSavedWithItsPasswordAndLoaded()
+        ' The password is stored encrypted and read back decrypted when the request is loaded.
+        Dim m As New SignRequestMaster With {.TokenID = "TOKSIGN1", .UserID = "UR0001", .Message = "Sign", .Notify = "", .ReqPswd = True, .Password = "sign-secret",
+            .SignRecipient = {New SignRequest_Recipients With {.SubTokenID = "SUBSIGN1", .Recp_Order = "0", .RecipientEmailID = "c@d.com", .RecipientName = "Carl", .status = "1"}},
+            .SignFileInfo = {New SignRequest_FileInfo With {.FileID = "FL00000001", .FileNamePath = "report.pdf"}},
+            .SignInfo = {New SignRequestSignInfo With {.FieldType = "Sign", .SignLocation = "1,1", .SignSize = "1,1", .SubTokenID = "SUBSIGN1", .FileID = "FL00000001", .PageNum = "1"}}}
+        Assert.True(m.CreateNewSignRequest("TOKSIGN1"))
+        Assert.NotEqual("sign-secret", SqlServerFixture.Scalar("SELECT PASSWORD FROM SIGNREQUEST_MASTER WHERE TOKENID='TOKSIGN1'"))
+        Dim l As New SignRequestMaster With {.TokenID = "TOKSIGN1"}
+        Assert.True(l.GetAllDetailsSignRequest("TOKSIGN1", 0))
+        Assert.Equal("sign-secret", l.Password)
     End Sub
 
     <Fact>
