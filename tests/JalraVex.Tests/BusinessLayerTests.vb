@@ -9,10 +9,12 @@ Public Class BusinessLayerTests
     <Fact>
     Public Sub ShareLinkSavedAndRead()
         Dim s As New MelranexSharedLink.ShareLink With {.TOKENID = "TOKSHARE1", .USERID = "UR0001", .SUBJECT = "Bills",
-            .DOCUMENTID = "FL00000001", .RECIPIENTS = "a@b.com", .WATERMARKID = ""}
+            .DOCUMENTID = "FL00000001", .RECIPIENTS = "a@b.com", .WATERMARKID = "", .REQUIREPASSWORD = True, .PASSWORD = "share-secret"}
         Assert.True(s.SaveSharedLink(SharedSaveMode.Insert, s))
         Dim r As New MelranexSharedLink.ShareLink("TOKSHARE1")
         Assert.Equal("Bills", r.SUBJECT)
+        ' kept encrypted, as the web's link login (sharedlogin) encrypts the typed password to compare it
+        Assert.Equal(GalbeRio.ModMain.EncryptString("share-secret", "1m22vvv5"), r.PASSWORD)
         Assert.Equal("report.pdf", r.DOCUMENTS)
         Assert.Equal(1, r.GetSharedListing(DataListFormat.AllListing, "UR0001").Rows.Count)
     End Sub
@@ -20,9 +22,12 @@ Public Class BusinessLayerTests
     <Fact>
     Public Sub RequestLinkSavedExpiredAndListed()
         Dim q As New MelranexRequestLink.RequestLink With {.TOKENID = "TOKREQ1", .CREATEDBY = "UR0001", .LOCATIONPATH = "\Bills",
-            .DESTFOLDERID = "FD00000001", .TITLE = "Send invoices", .EMAILEDTO = "v@x.com"}
+            .DESTFOLDERID = "FD00000001", .TITLE = "Send invoices", .EMAILEDTO = "v@x.com", .REQUIREPASSWORD = True, .PASSWORD = "upload-secret"}
         Assert.True(q.SaveRequestLink(RequestSaveMode.Insert, q))
         Assert.Equal("Send invoices", New MelranexRequestLink.RequestLink("TOKREQ1").TITLE)
+        ' stored encrypted, read back as typed (the upload page compares it so)
+        Assert.NotEqual("upload-secret", SqlServerFixture.Scalar("SELECT PASSWORD FROM REQUEST_LINKS WHERE TOKENID='TOKREQ1'"))
+        Assert.Equal("upload-secret", New MelranexRequestLink.RequestLink("TOKREQ1").PASSWORD)
         Assert.True(q.SaveRequestLink(RequestSaveMode.Expire, q))
         Assert.Equal(0, q.GetRequestListing(RequestDataListFormat.AllListing, "UR0001").Rows.Count)
         Assert.Equal(1, q.GetRequestListing(RequestDataListFormat.OnlyExpired, "UR0001").Rows.Count)
