@@ -1001,7 +1001,7 @@ Partial Module mainMod
                         If cVal <> "" Then
                             cValono = OldDecrypt(cVal)
                             If cValono IsNot Nothing Then
-                                cValen = EncryptString(cValono)
+                                cValen = EncryptString(cValono, GetCpuid())
                                 cmd = New SqlCommand("UPDATE DSNCONNECTIONDATA SET PASSWORD = @PASSWORD WHERE DSNNAME=@DSNNAME", conn)
                                 cmd.Parameters.AddWithValue("@PASSWORD", cValen)
                                 cmd.Parameters.AddWithValue("@DSNNAME", dtpswd.Rows(i)("DSNNAME"))
