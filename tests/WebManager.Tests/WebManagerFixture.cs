@@ -82,6 +82,7 @@ namespace WebManager.Tests
             psi.EnvironmentVariables["SQLSTANDIN_PORT"] = sqlPort.ToString();
             psi.EnvironmentVariables["SQLSTANDIN_DATA"] = data;
             psi.EnvironmentVariables["DVSB_ADMINPWD"] = AdminPassword;
+            psi.EnvironmentVariables["DVSB_SAPWD"] = "standin";
             using (var p = Process.Start(psi))
             {
                 string output = p.StandardOutput.ReadToEnd() + p.StandardError.ReadToEnd();
