@@ -9,3 +9,7 @@ if [ -n "$missing" ]; then
   apt-get update -qq
   DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $missing
 fi
+# The suite's common log folder, made as the product's install makes ProgramData\Melranex (CommonApplicationData is
+# /usr/share under Mono): the programs, services and jobs write their logs there; every user may add files.
+mkdir -p /usr/share/Melranex
+chmod 1777 /usr/share/Melranex
