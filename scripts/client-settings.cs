@@ -10,5 +10,10 @@ key.SetValue("DBNAME", db);
 key.SetValue("DBPWD", GalbeRio.ModMain.EncryptString(pwd, "1m22vvv5"));   // the DVSBSA password, as the client's setup stores it
 key.SetValue("LNCULTURE", "en-US");
 key.SetValue("LIn", "True");   // signed in: the add-ins ask for it (and a running dvClient) before each job
+// Windows reads a value under any spelling; Mono's registry only under the one written: 055's repository dialog
+// (client mode) asks for these.
+foreach (var n in new[] { "SQLINSTANCENAME:SQLInstanceName", "DBNAME:DBName", "DBPWD:DBpwd" })
+    key.SetValue(n.Split(':')[1], key.GetValue(n.Split(':')[0]));
+key.SetValue("shortcut", "DV");   // the repository dialog's side bar, as the client's first start leaves it
 key.Close();
 System.Console.WriteLine("client settings set: SYSLG=UR0001 SQLINSTANCENAME=127.0.0.1," + port + " DBNAME=" + db);

@@ -52,9 +52,25 @@ Partial Public Module MainModule
             FillOfficeExtention()
             FillGDPictureSupoortedExtensions()
             FillAutoStampData()
+            ' The state files the add-ins read at each open (GalbeRio FindXMlText, FindViewFileXmlValue): empty at first.
+            CreateCheckOutXml()
+            If Not File.Exists(ViewStatusFile) Then xmlWriteFirst("ViewStatusSB", ViewStatusFile)
         Catch ex As Exception
             WriteLogError(LogLocation.Client, ex)
         End Try
+    End Sub
+
+    ''' <summary>ViewStatusSB.xml: the documents the user viewed, by file id (the tag) and local path, as COStatusSB.XML holds the check-outs.</summary>
+    Public ReadOnly Property ViewStatusFile As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\ViewStatusSB.xml"
+
+    ''' <summary>Records a viewed document in ViewStatusSB.xml (its earlier entry replaced).</summary>
+    Public Sub AddViewXML(ByVal strFileID As String, ByVal strLocal As String)
+        Dim xml As New Xml.XmlDocument
+        If Not File.Exists(ViewStatusFile) Then xmlWriteFirst("ViewStatusSB", ViewStatusFile)
+        xml.Load(ViewStatusFile)
+        If xml.DocumentElement.SelectSingleNode(strFileID) IsNot Nothing Then xml.DocumentElement.RemoveChild(xml.DocumentElement.SelectSingleNode(strFileID))
+        xml.DocumentElement.AppendChild(xml.CreateElement(strFileID)).InnerText = strLocal
+        xml.Save(ViewStatusFile)
     End Sub
 
     ''' <summary>The client's icon on a form.</summary>

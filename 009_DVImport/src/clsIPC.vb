@@ -52,6 +52,7 @@ Public Class clsIPC
                     Dim strFileID As String = Path.GetFileName(ov.arrIDPath(0).ToString)
                     Dim strName As String = Path.Combine(strFileID, Path.GetFileName(ov.arrNamePath(0).ToString))
                     If DownloadFile(strName, strFileID) Then
+                        AddViewXML(strFileID, Path.Combine(strDownloadPath, strName))
                         ReturnMessageIPC = "DVVF|1|" & Path.Combine(strDownloadPath, strName) & "|" & strFileID & "|"
                     Else
                         ReturnMessageIPC = "DVVF|0"

@@ -87,6 +87,12 @@ Partial Public Class frmAddFileFolder
     ''' <summary>The destination's profiles for the profile picker, and the workflows of the profile.</summary>
     Private Sub GetProfile()
         PropProf.clear_lkpProfile(strUserId, ConnectionString)
+        ' As the list is refilled when files are added: the folder's profiles, or those that file by profile.
+        If rdgFiling.SelectedIndex = 0 Then
+            PropProf.GetLookupData(strFolderHeader, False, False)
+        Else
+            PropProf.getProfilebased_filling("-1", False, strFolderHeader)
+        End If
         FillWF()
     End Sub
 

@@ -113,3 +113,8 @@ GO
 -- user editors sets USERMASTER.ALLOWWEBACCESS, so without it no one could sign in to a new repository's web client.
 UPDATE USERMASTER SET ALLOWWEBACCESS = 1 WHERE USERID = 'UR0001'
 GO
+-- 055 (frmOpenvault's start): the repository dialog's window size (none kept yet: it opens maximized) and its
+-- searched folders and file names (none yet), for the defaults user.
+INSERT INTO USER_SETTINGS (USERID, TAGCODE, DEFAULTVALUE, CURRENTVALUE) VALUES
+('UR0000', 'OpenVaultWindowSize', '0,0,0,0,0', NULL), ('UR0000', 'ModifiedFolderSearch', '', NULL), ('UR0000', 'ModifiedFilenameWithPath', '', NULL)
+GO

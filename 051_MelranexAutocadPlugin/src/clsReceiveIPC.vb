@@ -15,8 +15,11 @@ Public Class clsReceiveIPC
                     intdocCount = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.Count
                     For activedoc = 1 To intdocCount
                         If arrMessage(1).Split("\"c).Last = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Name.Split("\"c).Last Then
+                            ' Filed by folder, the reply has no local path (as Word's add-in reads it): the drawing stays where it is.
+                            If arrMessage(2) <> "" Then
                             IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(arrMessage(2)))
                             Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.SaveAs(arrMessage(2).ToString(), True, Autodesk.AutoCAD.DatabaseServices.DwgVersion.AC1027, Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.SecurityParameters)
+                            End If
                             AddHashTableData(ArrCheckOutDocument, arrMessage(2).ToString, arrMessage(3))
                             btnSave.IsEnabled = False
                             btnCheckin.IsEnabled = True

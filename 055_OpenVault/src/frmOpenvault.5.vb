@@ -281,7 +281,7 @@ Partial Public Class frmOpenvault : Inherits DevExpress.XtraEditors.XtraForm
             ' Zero width hides the id columns, but their values stay available in SubItems.
             lvdrfl.Columns(4).Width = 0
             lvdrfl.Columns(5).Width = 0 : lvdrfl.Columns(6).Width = 0
-            If NavBarControl1.Groups(0).SelectedLink.ItemName = "RECENT" Then
+            If NavBarControl1.Groups(0).SelectedLink?.ItemName = "RECENT" Then
                 lvdrfl.Columns(3).Text = "Accessed"
             End If
         Catch ex As Exception

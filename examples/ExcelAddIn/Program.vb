@@ -14,7 +14,6 @@ Module Program
         Dim addin As DVSBExcel07.ThisAddIn = AddInHost.Load(Of DVSBExcel07.ThisAddIn)(app)
         AddInHost.Start(addin)
         Dim ribbon = AddInHost.LoadRibbon(addin, "Microsoft.Excel.Workbook")
-        GetType(DVSBExcel07.ThisAddIn).Assembly.GetType("DVSBExcel07.ModMain").GetField("objdb").SetValue(Nothing, DVImport.MainModule.objDB)
         app.Workbooks.Open(Path.GetFullPath(args(0)))
         For Each callback As String In args.Skip(1)
             ribbon.Click(callback)

@@ -11,35 +11,16 @@ Imports Microsoft.Win32
 ' Usage: ImportTwoFiles.exe file1 file2
 Module Program
     Private strFolderID As String
-    Private strProfileID As String
     Private ReadOnly done As New HashSet(Of Form)
 
     Sub Main(ByVal args() As String)
-        ' The client's stored password is decrypted through the placeholder key, which gives none, so the session
-        ' start makes no connection of its own: the example hands it the one the settings name (the stand-in takes
-        ' the password setup stored for DVSBSA).
-        ' Message boxes are answered OK (the stored password's decryption is reported in one when show_error is on).
+        ' Message boxes are answered OK.
         Dim tmr As New Timer With {.Interval = 300}
         AddHandler tmr.Tick, Sub() UserPart(Path.GetDirectoryName(Path.GetFullPath(args(0))))
         tmr.Start()
-        Dim strConn As String
-        Using key As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False), srv As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", False)
-            strConn = GalbeRio.ModMain.GetSQLConnectionStringBuilder(key.GetValue("SQLINSTANCENAME"), "DVSBSA", srv.GetValue("DVSBSa"), key.GetValue("DBNAME"), "True", "True")
-        End Using
-        MainModule.objDB = New DBOperation.clsSQLDBOperation(strConn)
-        JalraVex.mainmodule.ConnectionString = strConn
         MainModule.Main(New String(0) {})
 
-        Dim arrOut As New ArrayList
-        MainModule.objDB.storeProcedureNonQuery("CREATEFOLDERPATH", New ArrayList From {"FOLDERPATH", "FOLDERID", "UID", "FOLDERIDPATH"},
-            New ArrayList From {"Imports", "0", MainModule.strUserId, DBNull.Value}, New ArrayList From {1, 1, 1, 2}, arrOut,
-            New ArrayList From {SqlDbType.NVarChar, SqlDbType.VarChar, SqlDbType.Char, SqlDbType.Char}, New ArrayList From {-1, 11, 6, 10})
-        strFolderID = arrOut(0).ToString.Trim
-        ' A repository without profiles gets one (the Server Manager's Profiles tab makes them): the import dialog
-        ' files into the profile the user picks.
-        MainModule.objDB.cmdExecuteNonQuery("INSERT INTO PROFILE (PROFILEID, PROFILENAME) SELECT @ID, @NAME WHERE NOT EXISTS (SELECT 1 FROM PROFILE)",
-            New ArrayList From {"@ID", "@NAME"}, New ArrayList From {"PR0001", "General"})
-        strProfileID = MainModule.objDB.cmdExecuteScalar("SELECT MIN(PROFILEID) FROM PROFILE").ToString
+        strFolderID = VaultPick.MakeImports(MainModule.objDB, MainModule.strUserId)
 
         Dim ipc As New clsIPC
         ipc.MessageParse("SENDTODVSB?" & Path.GetFullPath(args(0)) & "?" & Path.GetFullPath(args(1)))
@@ -76,15 +57,13 @@ Module Program
                                                  bmp.Save(Path.Combine(strPictureDir, "import-dialog.png"), Imaging.ImageFormat.Png)
                                              End Using
                                              dlg.cmdPath.PerformClick(dlg.cmdPath.Properties.Buttons(0))
-                                             dlg.PropProf.ProfileId = strProfileID
+                                             VaultPick.PickProfile(dlg)
                                              dlg.cmdImport.PerformClick()
                                          End Sub))
-            ElseIf TypeOf f Is OpenVault.frmOpenvault Then
+            ElseIf TypeOf f Is OpenVault.frmOpenvault AndAlso VaultPick.Shown(f) Then
                 done.Add(f)
                 Dim ov As OpenVault.frmOpenvault = CType(f, OpenVault.frmOpenvault)
-                ov.arrIDPath.Add(strFolderID)
-                ov.arrNamePath.Add("Repository\Imports")
-                ov.DialogResult = DialogResult.OK
+                f.BeginInvoke(New Action(Sub() VaultPick.Pick(ov, {"Imports"}, Path.Combine(strPictureDir, "repository-dialog.png"))))
             End If
         Next
     End Sub

@@ -2,10 +2,9 @@ Imports System.IO
 Imports DVImport
 Imports Microsoft.Win32
 
-' Shared by the Office add-in examples (linked into each): the connection the session and the repository dialog are handed (the
-' client's stored password is decrypted through the placeholder key, which gives none), the user's part in 009's dialogs (the import
-' dialog files into the repository folder "Imports", made at the top when missing, with the first profile; the
-' repository dialog picks the document of the file's name there) and the document's row as the database holds it.
+' Shared by the Office add-in examples (linked into each): the user's part in 009's dialogs (the import dialog files into
+' the repository folder "Imports", made at the top when missing, with the first profile; in the repository dialog the
+' user opens "Imports" and picks the document of the file's name there) and the document's row as the database holds it.
 Module UserPart
     Private strFolderID As String
     Private strFileName As String
@@ -16,20 +15,13 @@ Module UserPart
 
     Sub Connect(ByVal fileName As String)
         strFileName = fileName
+        ' The example's own reads of the database (the rows it prints; the folder and profile a user would have made in
+        ' the Server Manager): the add-in, its session and the repository dialog build their own connections.
         Using key As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False), srv As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", False)
             strConn = GalbeRio.ModMain.GetSQLConnectionStringBuilder(key.GetValue("SQLINSTANCENAME"), "DVSBSA", srv.GetValue("DVSBSa"), key.GetValue("DBNAME"), "True", "True")
+            Dim db As New DBOperation.clsSQLDBOperation(strConn)
+            strFolderID = VaultPick.MakeImports(db, key.GetValue("SYSLG"))
         End Using
-        MainModule.objDB = New DBOperation.clsSQLDBOperation(strConn)
-        JalraVex.mainmodule.ConnectionString = strConn
-        GetType(OpenVault.frmOpenvault).Assembly.GetType("OpenVault.modOpenvault").GetField("objDB").SetValue(Nothing, MainModule.objDB)
-        MainModule.Main(New String(0) {})
-        Dim arrOut As New ArrayList
-        MainModule.objDB.storeProcedureNonQuery("CREATEFOLDERPATH", New ArrayList From {"FOLDERPATH", "FOLDERID", "UID", "FOLDERIDPATH"},
-            New ArrayList From {"Imports", "0", MainModule.strUserId, DBNull.Value}, New ArrayList From {1, 1, 1, 2}, arrOut,
-            New ArrayList From {SqlDbType.NVarChar, SqlDbType.VarChar, SqlDbType.Char, SqlDbType.Char}, New ArrayList From {-1, 11, 6, 10})
-        strFolderID = arrOut(0).ToString.Trim
-        MainModule.objDB.cmdExecuteNonQuery("INSERT INTO PROFILE (PROFILEID, PROFILENAME) SELECT @ID, @NAME WHERE NOT EXISTS (SELECT 1 FROM PROFILE)",
-            New ArrayList From {"@ID", "@NAME"}, New ArrayList From {"PR0001", "General"})
         strFileId = FileId()
     End Sub
 
@@ -82,15 +74,13 @@ Module UserPart
                 Dim dlg As frmAddFileFolder = CType(f, frmAddFileFolder)
                 f.BeginInvoke(New Action(Sub()
                                              dlg.cmdPath.PerformClick(dlg.cmdPath.Properties.Buttons(0))
-                                             dlg.PropProf.ProfileId = MainModule.objDB.cmdExecuteScalar("SELECT MIN(PROFILEID) FROM PROFILE").ToString
+                                             VaultPick.PickProfile(dlg)
                                              dlg.cmdImport.PerformClick()
                                          End Sub))
-            ElseIf TypeOf f Is OpenVault.frmOpenvault Then
+            ElseIf TypeOf f Is OpenVault.frmOpenvault AndAlso VaultPick.Shown(f) Then
                 Dim ov As OpenVault.frmOpenvault = CType(f, OpenVault.frmOpenvault)
                 Dim folder As Boolean = IsFolderPick(ov)
-                ov.arrIDPath.Add(If(folder, strFolderID, strFolderID & "\" & strFileId))
-                ov.arrNamePath.Add("Repository\Imports" & If(folder, "", "\" & strFileName))
-                ov.DialogResult = DialogResult.OK
+                f.BeginInvoke(New Action(Sub() VaultPick.Pick(ov, If(folder, {"Imports"}, {"Imports", strFileName}))))
             Else
                 done.Remove(f)
             End If

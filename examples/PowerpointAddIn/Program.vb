@@ -14,7 +14,6 @@ Module Program
         Dim addin As DVSBPowerpoint07.ThisAddIn = AddInHost.Load(Of DVSBPowerpoint07.ThisAddIn)(app)
         AddInHost.Start(addin)
         Dim ribbon = AddInHost.LoadRibbon(addin, "Microsoft.PowerPoint.Presentation")
-        GetType(DVSBPowerpoint07.ThisAddIn).Assembly.GetType("DVSBPowerpoint07.ModMain").GetField("objdb").SetValue(Nothing, DVImport.MainModule.objDB)
         app.Presentations.Open(Path.GetFullPath(args(0)))
         For Each callback As String In args.Skip(1)
             ribbon.Click(callback)

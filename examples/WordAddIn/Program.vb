@@ -14,7 +14,6 @@ Module Program
         Dim addin As DVSBWord07.ThisAddIn = AddInHost.Load(Of DVSBWord07.ThisAddIn)(app)
         AddInHost.Start(addin)
         Dim ribbon = AddInHost.LoadRibbon(addin, "Microsoft.Word.Document")
-        GetType(DVSBWord07.ThisAddIn).Assembly.GetType("DVSBWord07.ModMain").GetField("objdb").SetValue(Nothing, DVImport.MainModule.objDB)
         app.Documents.Open(Path.GetFullPath(args(0)))
         For Each callback As String In args.Skip(1)
             ribbon.Click(callback)

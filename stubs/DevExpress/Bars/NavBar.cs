@@ -156,7 +156,7 @@ namespace DevExpress.XtraNavBar
         public bool ExpandGroups { get; set; } = true;
         public ExpandElementMode ExpandElementMode { get; set; }
         public NavBarGroup ActiveGroup { get => active ?? (Groups.Count > 0 ? Groups[0] : null); set { active = value; if (value != null) value.Expanded = true; Rebuild(); } }
-        public NavBarItemLink SelectedLink { get => selected; set { selected = value; Rebuild(); } }
+        public NavBarItemLink SelectedLink { get => selected; set { selected = value; if (value?.Group != null) value.Group.SelectedLink = value; Rebuild(); } }
         NavBarItemLink selected;
         public DevExpress.XtraNavBar.ViewInfo.BaseViewInfoRegistrator View { get; set; }
         public NavBarViewKind PaintStyleKind { get => kind; set { kind = value; Rebuild(); } }
