@@ -188,7 +188,7 @@ Partial Public NotInheritable Class ThisAddIn
     Private Sub Application_WindowActivate(ByVal Wb As Microsoft.Office.Interop.Excel.Workbook, ByVal Wn As Microsoft.Office.Interop.Excel.Window) Handles Application.WindowActivate
         Try
             If Application.Workbooks.Count > 0 Then
-                Runtime.InteropServices.Marshal.ReleaseComObject(Application.Workbooks)
+                If Runtime.InteropServices.Marshal.IsComObject(Application.Workbooks) Then Runtime.InteropServices.Marshal.ReleaseComObject(Application.Workbooks)
                 If Not IsbtnSaveasNew_enabled Then
                     IsbtnSave_enabled = True
                 End If
@@ -391,7 +391,7 @@ Partial Public NotInheritable Class ThisAddIn
 
             If (Wb.Path.ToString = "") Then
                 If Application.Workbooks.Count > 0 Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(Wb)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(Wb) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Wb)
 
                     If Not IsbtnSaveasNew_enabled Then
                         IsbtnSave_enabled = True

@@ -180,7 +180,7 @@ IRibbonExtensibility
 
         If (Application.Documents.Count > 0) Then
             IsbtnSave_enabled = True
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(Application.Documents)
+            If System.Runtime.InteropServices.Marshal.IsComObject(Application.Documents) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Application.Documents)
         End If
         ' The checked-out table alone decides the button set. The Save flag set just above is
         ' replaced by both branches.

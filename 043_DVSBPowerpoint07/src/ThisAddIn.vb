@@ -178,7 +178,7 @@ IRibbonExtensibility
 
         If (Application.Presentations.Count > 0) Then
             IsbtnSave_enabled = True
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(Application.Presentations)
+            If System.Runtime.InteropServices.Marshal.IsComObject(Application.Presentations) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Application.Presentations)
         End If
         ' The checked-out table alone decides the button set. The Save flag set just above is
         ' replaced by both branches.

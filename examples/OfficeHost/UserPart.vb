@@ -81,6 +81,16 @@ Module UserPart
                 Dim ov As OpenVault.frmOpenvault = CType(f, OpenVault.frmOpenvault)
                 Dim folder As Boolean = IsFolderPick(ov)
                 f.BeginInvoke(New Action(Sub() VaultPick.Pick(ov, If(folder, {"Imports"}, {"Imports", strFileName}))))
+            ElseIf f.Name = "frmOption" AndAlso VaultPick.Shown(f) Then
+                ' Outlook's options: the user looks at them (a picture in the temp folder) and presses OK.
+                f.BeginInvoke(New Action(Sub()
+                                             Application.DoEvents()
+                                             Using bmp As New Drawing.Bitmap(f.Width, f.Height), g As Drawing.Graphics = Drawing.Graphics.FromImage(bmp)
+                                                 g.CopyFromScreen(f.Location, Drawing.Point.Empty, f.Size)
+                                                 bmp.Save(Path.Combine(Path.GetTempPath(), "options-dialog.png"), Drawing.Imaging.ImageFormat.Png)
+                                             End Using
+                                             CType(f.Controls.Find("btnOk", True)(0), Button).PerformClick()
+                                         End Sub))
             Else
                 done.Remove(f)
             End If

@@ -12,12 +12,8 @@ Public Class DVImportTests
         Start()
     End Sub
 
-    ' The session start as a caller runs it. The client's stored password is decrypted through the placeholder key,
-    ' which gives none and so no connection of its own: the test hands the session the connection the registry names.
+    ' The session start as a caller runs it: its connection from the client's settings.
     Private Shared Sub Start()
-        MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
-        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
-        GetType(OpenVault.frmOpenvault).Assembly.GetType("OpenVault.modOpenvault").GetField("objDB").SetValue(Nothing, MainModule.objDB)
         MainModule.Main(New String(0) {})
     End Sub
 

@@ -16,9 +16,6 @@ Partial Public NotInheritable Class SqlServerFixture
     End Sub
 
     Private Sub Started()
-        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "SYSLG", "UR0001")
-        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "SQLINSTANCENAME", "127.0.0.1," & Port)
-        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "DBNAME", "DVSB")
-        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "LNCULTURE", "en-US")
+        SetClientSettings()
     End Sub
 End Class

@@ -10,20 +10,14 @@ Public Class MelranexAutocadPluginTests
     Private ReadOnly fx As SqlServerFixture
     Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "MelranexAutocadPlugin.Tests", Guid.NewGuid.ToString("N"))
 
-    ' The host starts once (the ribbon's buttons are the module's own); the client's session and the add-in's own
-    ' connection are made from the stored password through the placeholder key, which gives none: the test hands
-    ' both the connection the settings name.
+    ' The host starts once (the ribbon's buttons are the module's own); the add-in and the client's session build their
+    ' own connections from the client's settings.
     Public Sub New(fx As SqlServerFixture)
         Me.fx = fx
         Directory.CreateDirectory(dir)
         If acad IsNot Nothing Then Return
         acad = New Autodesk.AutoCAD.ApplicationServices.Application
-        Dim db As New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
-        MainModule.objDB = db
-        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
-        GetType(OpenVault.frmOpenvault).Assembly.GetType("OpenVault.modOpenvault").GetField("objDB").SetValue(Nothing, db)
         Call New MelranexAutocadPlugin.MelranexApplication().Initialize()
-        GetType(MelranexAutocadPlugin.MelranexApplication).Assembly.GetType("MelranexAutocadPlugin.ModMain").GetField("objdb").SetValue(Nothing, db)
     End Sub
 
     Private Shared Function Buttons() As RibbonButton()

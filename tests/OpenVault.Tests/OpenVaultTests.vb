@@ -12,10 +12,6 @@ Public Class OpenVaultTests
     ' The picker as its client hosts (006, 024, 034, 039) create it, for user bob.
     Private Shared Function Open(ByVal flag As String) As frmOpenvault
         Dim f As New frmOpenvault("UR0002", flag, "", False, "*.msg", "DV", False, frmOpenvault.OpenVaultCallFrom.Client)
-        ' The registry's DBpwd is decrypted with the product's placeholder key, which gives no password and so no
-        ' connection; the test hands the form the connection the registry names.
-        GetType(frmOpenvault).Assembly.GetType("OpenVault.modOpenvault").GetField("objDB").SetValue(Nothing, New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString))
-        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
         f.Show()
         Application.DoEvents()
         Return f
@@ -185,8 +181,8 @@ Partial Public NotInheritable Class SqlServerFixture
     End Sub
 
     Private Sub Started()
-        For Each v As String() In {({"Server", "127.0.0.1"}), ({"SQLInstanceName", "127.0.0.1," & Port}), ({"DBName", "DVSB"}), ({"DBpwd", "x"}),
-                                   ({"shortcut", "DV@MW@RECENT@SEARCH@SAVESEARCH"}), ({"OpenVault", "MelraNex"})}
+        SetClientSettings()
+        For Each v As String() In {({"Server", "127.0.0.1"}), ({"shortcut", "DV@MW@RECENT@SEARCH@SAVESEARCH"}), ({"OpenVault", "MelraNex"})}
             SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", v(0), v(1))
         Next
     End Sub

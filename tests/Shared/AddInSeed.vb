@@ -20,10 +20,7 @@ Partial Public NotInheritable Class SqlServerFixture
     End Sub
 
     Private Sub Started()
-        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "SYSLG", "UR0001")
-        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "SQLINSTANCENAME", "127.0.0.1," & Port)
-        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "DBNAME", "DVSB")
-        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "LNCULTURE", "en-US")
+        SetClientSettings()
         SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "LIn", "True")
         Dim exe As String = IO.Path.Combine(data, "dvClient")
         IO.Directory.CreateDirectory(data)

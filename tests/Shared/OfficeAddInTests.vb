@@ -21,14 +21,8 @@ Public MustInherit Class OfficeAddInTests
 
     Protected Sub New(fx As SqlServerFixture)
         Directory.CreateDirectory(dir)
-        ' The session start decrypts the stored password through the placeholder key, which gives none: the test
-        ' hands the session and the add-in the connection the settings name.
-        MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
-        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
-        GetType(OpenVault.frmOpenvault).Assembly.GetType("OpenVault.modOpenvault").GetField("objDB").SetValue(Nothing, MainModule.objDB)
+        ' The session, the add-in and the repository dialog build their own connections from the client's settings.
         If addin Is Nothing Then StartHost()
-        addin.GetType().Assembly.GetType(addin.GetType().Namespace & ".ModMain").GetField("objdb").SetValue(Nothing, MainModule.objDB)
-        MainModule.Main(New String(0) {})
         For Each p As Object In Files
             p.Close()
         Next

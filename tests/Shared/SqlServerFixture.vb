@@ -86,6 +86,16 @@ Partial Public NotInheritable Class SqlServerFixture
         key.SetValue(name, value)
     End Sub
 
+    ' The client's settings (HKCU Software\Melranex\DVSB) of user UR0001 on this server, as scripts/client-settings.cs
+    ' writes them: the session (009), the add-ins and 055's dialog build their own connection from them (DBPWD encrypted).
+    Public Sub SetClientSettings()
+        Dim pwd As Object = Type.GetType("GalbeRio.ModMain, GalbeRio").GetMethod("EncryptString").Invoke(Nothing, {"x", "1m22vvv5"})
+        For Each v As Object() In {({"SYSLG", "UR0001"}), ({"SQLINSTANCENAME", "127.0.0.1," & Port}), ({"SQLInstanceName", "127.0.0.1," & Port}),
+                                   ({"DBNAME", "DVSB"}), ({"DBName", "DVSB"}), ({"DBPWD", pwd}), ({"DBpwd", pwd}), ({"LNCULTURE", "en-US"}), ({"shortcut", "DV"})}
+            SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", CStr(v(0)), v(1))
+        Next
+    End Sub
+
     Public Shared Function Scalar(ByVal sql As String, ParamArray values As Object()) As Object
         Using c As New SqlConnection(ConnectionString), cmd As New SqlCommand(sql, c)
             c.Open()
