@@ -128,6 +128,7 @@ Partial Public Class frmAddFileFolder
             If FileFolderRight(strParentID, MainModule.RIGHT.NEWFILE, Nothing) = True Then
                 cmdPath.Text = strParentPath
                 cmdPath.ToolTip = cmdPath.Text
+                cmdPath.Tag = strParentID
                 ' The profile lookup is cleared only on the first pick, while no parent path is
                 ' stored yet.
                 If strFullParentIDPath = "" Then
