@@ -35,7 +35,7 @@ Public Class DVImportTests
             Invoke(f, "cmdPath_ButtonClick", f.cmdPath, Nothing)
         End Using
         ' the profile picked in the profile picker
-        f.PropProf.ProfileId = "PR0001"
+        Boxes.Find(Of LookUpEdit)(f, "lkpProfile").EditValue = "PR0001"
         f.cmdImport.PerformClick()
     End Sub
 
@@ -97,6 +97,9 @@ Public Class DVImportTests
         Assert.Contains("board minutes", previewed)
         Assert.Equal({"minutes.txt", "plan.txt"}, Files("FD00000001"))
         Assert.Equal(Text.Encoding.UTF8.GetBytes("site plan"), CType(SqlServerFixture.Scalar("SELECT DOCUMENT FROM CONTAINER WHERE FILENAME='plan.txt'"), Byte()))
+        ' The profile picked, with its index's value.
+        Assert.Equal({"PR0001", "REF-1"}, {CStr(SqlServerFixture.Scalar("SELECT PROFID FROM CONTAINER WHERE FILENAME='plan.txt'")),
+                     CStr(SqlServerFixture.Scalar("SELECT P.PROPERTYVALUE FROM FILEPROPERTIES P INNER JOIN CONTAINER C ON C.FILEID=P.FILEID WHERE C.FILENAME='plan.txt' AND P.PROPERTYID='PP0001'"))})
         SqlServerFixture.Scalar("DELETE FROM CONTAINER")
     End Sub
 
@@ -191,6 +194,8 @@ Public Class DVImportTests
         Assert.Equal({"DVVF", "1"}, reply.Take(2).ToArray)
         Assert.Equal(id, reply(3))
         Assert.Equal("terms of sale", File.ReadAllText(reply(2)))
+        ' Recorded where the add-ins' open reads it (GalbeRio FindViewFileXmlValue).
+        Assert.Equal(id, GalbeRio.ModMain.FindViewFileXmlValue(reply(2)))
         SqlServerFixture.Scalar("DELETE FROM CONTAINER")
     End Sub
     ' ADCO checks the picked document out and downloads it; ADCI files the edited copy as its new version; ADUC

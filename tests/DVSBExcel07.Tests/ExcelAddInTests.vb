@@ -10,6 +10,18 @@ Public Class ExcelAddInTests
         MyBase.New(fx)
     End Sub
 
+    ' A workbook's window activated (WindowActivate) enables Save: the handler runs to its end on the host's collection.
+    <Fact>
+    Public Sub WindowActivationEnablesSave()
+        Dim m As Type = GetType(DVSBExcel07.ThisAddIn).Assembly.GetType("DVSBExcel07.ModMain")
+        m.GetProperty("IsbtnSave_enabled").SetValue(Nothing, False)
+        Dim p As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".xlsx")
+        File.WriteAllText(p, "book")
+        app.Workbooks.Open(p)
+        Assert.True(CBool(m.GetProperty("IsbtnSave_enabled").GetValue(Nothing)))
+        app.ActiveWorkbook.Close()
+    End Sub
+
     Protected Overrides Sub StartHost()
         app = New Excel.Application
         addin = AddInHost.Load(Of DVSBExcel07.ThisAddIn)(app)

@@ -15,11 +15,6 @@ Public Class OutlookAddInTests
 
     Public Sub New(fx As SqlServerFixture)
         Directory.CreateDirectory(dir)
-        ' The session start decrypts the stored password through the placeholder key, which gives none: the test
-        ' hands the session the connection the settings name.
-        MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
-        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
-        GetType(OpenVault.frmOpenvault).Assembly.GetType("OpenVault.modOpenvault").GetField("objDB").SetValue(Nothing, MainModule.objDB)
         If addin Is Nothing Then
             app = New Outlook.Application
             addin = AddInHost.Load(Of ThisAddIn)(app)
@@ -50,6 +45,27 @@ Public Class OutlookAddInTests
     Private Shared Function Document(ByVal name As String) As Byte()
         Return CType(SqlServerFixture.Scalar("SELECT DOCUMENT FROM CONTAINER WHERE FILENAME=@p0", name), Byte())
     End Function
+
+    ' The Options dialog shows its controls in place (OK and Cancel side by side at its foot) and keeps what is set.
+    <Fact>
+    Public Sub OptionsAreLaidOutAndKeptOnOk()
+        Dim okBox, cancelBox As Drawing.Rectangle, client As Drawing.Size
+        Using bx As New Boxes
+            bx.On(Of frmOption)(Sub(f)
+                                    Dim ok As Control = Boxes.Find(Of Control)(f, "btnOk"), cancel As Control = Boxes.Find(Of Control)(f, "btnCancel")
+                                    okBox = f.RectangleToClient(ok.RectangleToScreen(ok.ClientRectangle))
+                                    cancelBox = f.RectangleToClient(cancel.RectangleToScreen(cancel.ClientRectangle))
+                                    client = f.ClientSize
+                                    Boxes.Find(Of DevExpress.XtraEditors.CheckEdit)(f, "ckbAttachmentTypes").Checked = True
+                                    Boxes.Find(Of Control)(f, "txtAttachmentsTypes").Text = ".pdf"
+                                    CType(ok, Button).PerformClick()
+                                End Sub)
+            explorer.Click("cmdOptionTab")
+        End Using
+        Assert.True(okBox.Bottom <= client.Height AndAlso cancelBox.Right <= client.Width AndAlso okBox.Right < cancelBox.Left, okBox.ToString & cancelBox.ToString)
+        Assert.Equal("PDF", CStr(SqlServerFixture.Scalar("SELECT CURRENTVALUE FROM USER_SETTINGS WHERE USERID='UR0001' AND TAGCODE='AttachmentsTypes'")))
+        SqlServerFixture.Scalar("DELETE FROM USER_SETTINGS WHERE TAGCODE='AttachmentsTypes'")
+    End Sub
 
     <Fact>
     Public Sub SaveMailFilesTheSelectedMail()

@@ -56,8 +56,10 @@ Public Class MelranexAutocadPluginTests
     <Fact>
     Public Sub SavePutsTheActiveDrawingIntoTheRepository()
         OpenDrawing("plan.dwg", "AC1027 plan")
-        Press("Save")
+        Assert.Empty(Press("Save"))
         Assert.Equal(Text.Encoding.UTF8.GetBytes("AC1027 plan"), CType(SqlServerFixture.Scalar("SELECT DOCUMENT FROM CONTAINER WHERE FILENAME='plan.dwg' AND FOLDERID='FD00000001'"), Byte()))
+        ' The reply handled (filed by folder: no local copy): the filed drawing's buttons.
+        Assert.True(Buttons().Single(Function(b) b.Text = "CheckIn").IsEnabled)
         SqlServerFixture.Scalar("DELETE FROM CONTAINER")
     End Sub
 
