@@ -31,11 +31,7 @@ Public Class MelranexAutocadPluginTests
         ImportDialog.Import(Sub() btn.CommandHandler.Execute(btn),
                             Sub(bx)
                                 texts = bx.Texts
-                                If fileId IsNot Nothing Then bx.On(Of OpenVault.frmOpenvault)(Sub(ov)
-                                                                                                  ov.arrIDPath.Add("CB00000001\FD00000001\" & fileId)
-                                                                                                  ov.arrNamePath.Add("Repository\Main\Documents\x.dwg")
-                                                                                                  ov.DialogResult = DialogResult.OK
-                                                                                              End Sub)
+                                If fileId IsNot Nothing Then bx.On(Of OpenVault.frmOpenvault)(Sub(ov) VaultUser.Pick(ov, "Main", "Documents", CStr(SqlServerFixture.Scalar("SELECT FILENAME FROM CONTAINER WHERE FILEID=@p0", fileId))))
                             End Sub)
         Return texts
     End Function

@@ -48,11 +48,7 @@ Public MustInherit Class OfficeAddInTests
     ' Check out: the document picked in the repository dialog is checked out and opened in the host.
     Private Function CheckOut(ByVal id As String, ByVal name As String) As List(Of String)
         Using bx As New Boxes
-            bx.On(Of OpenVault.frmOpenvault)(Sub(ov)
-                                                 ov.arrIDPath.Add("CB00000001\FD00000001\" & id)
-                                                 ov.arrNamePath.Add("Repository\Main\Documents\" & name)
-                                                 ov.DialogResult = DialogResult.OK
-                                             End Sub)
+            bx.On(Of OpenVault.frmOpenvault)(Sub(ov) VaultUser.Pick(ov, "Main", "Documents", name))
             ribbon.Click("btnCheckout")
             Return bx.Texts
         End Using
