@@ -7,7 +7,7 @@ Imports Microsoft.Win32
 ' session start, then clsIPC.MessageParse("SENDTODVSB?file?file"), which opens the import dialog with the files. The
 ' user's part in the dialog is done here: preview the first file, pick the repository folder "Imports" (made at the
 ' top of the repository when missing) in the repository dialog, pick a profile, Import. Then the folder's
-' documents as the database lists them. A picture of the dialog is saved beside the files.
+' documents as the database lists them. Pictures of the two dialogs are saved beside the files.
 ' Usage: ImportTwoFiles.exe file1 file2
 Module Program
     Private strFolderID As String

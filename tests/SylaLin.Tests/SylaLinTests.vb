@@ -20,10 +20,7 @@ Partial Public NotInheritable Class SqlServerFixture
     End Sub
 
     Private Sub Started()
-        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "SYSLG", "UR0001")
-        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "SQLINSTANCENAME", "127.0.0.1," & Port)
-        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "DBNAME", "DVSB")
-        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "LNCULTURE", "en-US")
+        SetClientSettings()
     End Sub
 End Class
 
@@ -32,11 +29,8 @@ End Class
 Public Class SylaLinTests
     Private Shared ReadOnly nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
 
-    ' The client's stored password is decrypted through the placeholder key, which gives no connection of its own:
-    ' each test hands the session the connection the registry names, as 009's tests do.
+    ' The session (009's start, run by SylaLin's) builds its own connection from the client's settings.
     Public Sub New()
-        DVImport.MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
-        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
     End Sub
 
     ' In the scanner window: the profile PF0001 chosen and Scan pressed, then ticks of 100 ms for the pages to come in.
