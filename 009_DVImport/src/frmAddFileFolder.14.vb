@@ -122,7 +122,7 @@ Partial Public Class frmAddFileFolder
             Dim blnFolder As Boolean = drItem("FILEFOLDER") = "F"
             Dim dtProp As DataTable = dsFile.Tables(If(blnFolder, "FOLDERPROPERTIES", "FILEPROPERTIES"))
             Dim arrVals() As String = strPropVals.Split("♠"c)
-            Dim arrIds() As String = strPropIds.Split(","c)
+            Dim arrIds() As String = strPropIds.TrimEnd(","c).Split(","c)
             For i As Integer = 0 To arrIds.Length - 1
                 Dim dr As DataRow = dtProp.NewRow
                 dr(If(blnFolder, "SFOLDERPATH", "SFILEPATH")) = drItem("PATH")
