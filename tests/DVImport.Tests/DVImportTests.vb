@@ -39,13 +39,9 @@ Public Class DVImportTests
         f.cmdImport.PerformClick()
     End Sub
 
-    ' The repository dialog's choice of one place, idPath (namePath), as a user picks it.
+    ' The repository dialog's choice of one place, idPath (namePath), as a user picks it: its folders opened in the list.
     Private Shared Function Pick(ByVal idPath As String, ByVal namePath As String) As Action(Of OpenVault.frmOpenvault)
-        Return Sub(ov)
-                   ov.arrIDPath.Add(idPath)
-                   ov.arrNamePath.Add(namePath)
-                   ov.DialogResult = DialogResult.OK
-               End Sub
+        Return Sub(ov) VaultUser.Pick(ov, namePath.Split("\"c).Skip(1).ToArray)
     End Function
 
     ' The file a sent to the Invoices folder through the import dialog (SENDTODVSB), as the add-ins send it.
