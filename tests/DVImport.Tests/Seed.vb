@@ -9,16 +9,17 @@ Partial Public NotInheritable Class SqlServerFixture
             "INSERT INTO USERMASTER (USERID,USERNAME,FULLNAME,DELFLAG) VALUES ('UR0001','admin','Admin User','1'),('UR0002','mia','Mia','1')",
             "INSERT INTO GROUPMASTER (GROUPID,GROUPNAME) VALUES ('GR0001','Administrators')",
             "INSERT INTO USERGROUP (GROUPID,USERID) VALUES ('GR0001','UR0001')",
-            "INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME,FOLDERHEADER) VALUES ('CB00000001','Main','0'),('FD00000001','Invoices','CB00000001')",
-            "INSERT INTO PROFILE (PROFILEID,PROFILENAME) VALUES ('PR0001','General')"}
+            "INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME,FOLDERHEADER,SECURITYID,OWNERID) VALUES ('CB00000001','Main','0','SE00000001','UR0001'),('FD00000001','Invoices','CB00000001','SE00000001','UR0001')",
+            "INSERT INTO SECURITYTEMPLATE (SECURITYID,USERID,URIGHTS) VALUES ('SE00000001','UR0002','YYYNNNNNNNNN')",
+            "INSERT INTO SERVERSETTINGS (TAGNAME,TAGVAL) VALUES ('ROOTNODE','Repository')",
+            "INSERT INTO PROFILE (PROFILEID,PROFILENAME) VALUES ('PR0001','General')",
+            "INSERT INTO PROPERTIES (PROPERTYID,PROPERTYNAME,DATATYPE) VALUES ('PP0001','Reference','TEXT')",
+            "INSERT INTO PROFILEPROPERTIES (PROFILEID,PROPERTYID,ORDERNO,SEQUENCE,DEFAULTVALUE) VALUES ('PR0001','PP0001',1,1,'REF-1')"}
             Exec(c, sql)
         Next
     End Sub
 
     Private Sub Started()
-        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "SYSLG", "UR0001")
-        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "SQLINSTANCENAME", "127.0.0.1," & Port)
-        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "DBNAME", "DVSB")
-        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "LNCULTURE", "en-US")
+        SetClientSettings()
     End Sub
 End Class

@@ -10,20 +10,14 @@ Public Class MelranexAutocadPluginTests
     Private ReadOnly fx As SqlServerFixture
     Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "MelranexAutocadPlugin.Tests", Guid.NewGuid.ToString("N"))
 
-    ' The host starts once (the ribbon's buttons are the module's own); the client's session and the add-in's own
-    ' connection are made from the stored password through the placeholder key, which gives none: the test hands
-    ' both the connection the settings name.
+    ' The host starts once (the ribbon's buttons are the module's own); the add-in and the client's session build their
+    ' own connections from the client's settings.
     Public Sub New(fx As SqlServerFixture)
         Me.fx = fx
         Directory.CreateDirectory(dir)
         If acad IsNot Nothing Then Return
         acad = New Autodesk.AutoCAD.ApplicationServices.Application
-        Dim db As New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
-        MainModule.objDB = db
-        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
-        GetType(OpenVault.frmOpenvault).Assembly.GetType("OpenVault.modOpenvault").GetField("objDB").SetValue(Nothing, db)
         Call New MelranexAutocadPlugin.MelranexApplication().Initialize()
-        GetType(MelranexAutocadPlugin.MelranexApplication).Assembly.GetType("MelranexAutocadPlugin.ModMain").GetField("objdb").SetValue(Nothing, db)
     End Sub
 
     Private Shared Function Buttons() As RibbonButton()
@@ -37,11 +31,7 @@ Public Class MelranexAutocadPluginTests
         ImportDialog.Import(Sub() btn.CommandHandler.Execute(btn),
                             Sub(bx)
                                 texts = bx.Texts
-                                If fileId IsNot Nothing Then bx.On(Of OpenVault.frmOpenvault)(Sub(ov)
-                                                                                                  ov.arrIDPath.Add("CB00000001\FD00000001\" & fileId)
-                                                                                                  ov.arrNamePath.Add("Repository\Main\Documents\x.dwg")
-                                                                                                  ov.DialogResult = DialogResult.OK
-                                                                                              End Sub)
+                                If fileId IsNot Nothing Then bx.On(Of OpenVault.frmOpenvault)(Sub(ov) VaultUser.Pick(ov, "Main", "Documents", CStr(SqlServerFixture.Scalar("SELECT FILENAME FROM CONTAINER WHERE FILEID=@p0", fileId))))
                             End Sub)
         Return texts
     End Function
@@ -62,8 +52,10 @@ Public Class MelranexAutocadPluginTests
     <Fact>
     Public Sub SavePutsTheActiveDrawingIntoTheRepository()
         OpenDrawing("plan.dwg", "AC1027 plan")
-        Press("Save")
+        Assert.Empty(Press("Save"))
         Assert.Equal(Text.Encoding.UTF8.GetBytes("AC1027 plan"), CType(SqlServerFixture.Scalar("SELECT DOCUMENT FROM CONTAINER WHERE FILENAME='plan.dwg' AND FOLDERID='FD00000001'"), Byte()))
+        ' The reply handled (filed by folder: no local copy): the filed drawing's buttons.
+        Assert.True(Buttons().Single(Function(b) b.Text = "CheckIn").IsEnabled)
         SqlServerFixture.Scalar("DELETE FROM CONTAINER")
     End Sub
 

@@ -13,17 +13,15 @@ Partial Public NotInheritable Class SqlServerFixture
             "INSERT INTO USERMASTER (USERID,USERNAME,FULLNAME,DELFLAG) VALUES ('UR0001','admin','Admin User','1'),('UR0002','mia','Mia','1')",
             "INSERT INTO GROUPMASTER (GROUPID,GROUPNAME) VALUES ('GR0001','Administrators')",
             "INSERT INTO USERGROUP (GROUPID,USERID) VALUES ('GR0001','UR0001')",
-            "INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME,FOLDERHEADER) VALUES ('CB00000001','Main','0'),('FD00000001','Documents','CB00000001')",
+            "INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME,FOLDERHEADER,SECURITYID,OWNERID) VALUES ('CB00000001','Main','0','SE00000001','UR0001'),('FD00000001','Documents','CB00000001','SE00000001','UR0001')",
+            "INSERT INTO SERVERSETTINGS (TAGNAME,TAGVAL) VALUES ('ROOTNODE','Repository'),('MSOFFICERMVLOCALSAVE','FALSE'),('MSOFFICESAVEOVERRIDE','FALSE')",
             "INSERT INTO PROFILE (PROFILEID,PROFILENAME) VALUES ('PR0001','General')"}
             Exec(c, sql)
         Next
     End Sub
 
     Private Sub Started()
-        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "SYSLG", "UR0001")
-        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "SQLINSTANCENAME", "127.0.0.1," & Port)
-        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "DBNAME", "DVSB")
-        SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "LNCULTURE", "en-US")
+        SetClientSettings()
         SetRegistry(Registry.CurrentUser, "Software\Melranex\DVSB", "LIn", "True")
         Dim exe As String = IO.Path.Combine(data, "dvClient")
         IO.Directory.CreateDirectory(data)
@@ -46,11 +44,7 @@ Friend Module ImportDialog
             bx.On(Of DVImport.frmAddFileFolder)(Sub(f)
                                                     shown = True
                                                     Using b2 As New Boxes
-                                                        b2.On(Of OpenVault.frmOpenvault)(Sub(ov)
-                                                                                             ov.arrIDPath.Add("CB00000001\FD00000001")
-                                                                                             ov.arrNamePath.Add("Repository\Main\Documents")
-                                                                                             ov.DialogResult = Windows.Forms.DialogResult.OK
-                                                                                         End Sub)
+                                                        b2.On(Of OpenVault.frmOpenvault)(Sub(ov) VaultUser.Pick(ov, "Main", "Documents"))
                                                         f.cmdPath.PerformClick(f.cmdPath.Properties.Buttons(0))
                                                     End Using
                                                     f.PropProf.ProfileId = "PR0001"
@@ -61,3 +55,4 @@ Friend Module ImportDialog
         Return shown
     End Function
 End Module
+
