@@ -348,6 +348,9 @@ Partial Public Class frmScanJobs
             lblText.Visible = True
             lblDatefrmt.Visible = True
             lblCntrVal.Visible = True
+            ' A new job files manually until profile filing is chosen: Save_ScanSetting stores any other index as
+            ' profile filing, and the job would come back as profile filing with no profile.
+            rdgFilling.SelectedIndex = 0
             ChkAutoFile.Checked = False
             pnlPreview.Location = New Point(6, 167)
             cmbPrefix.SelectedIndex = -1

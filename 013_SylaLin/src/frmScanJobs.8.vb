@@ -39,7 +39,7 @@ Partial Public Class frmScanJobs
     Private WithEvents txtName As New RepositoryItemTextEdit
     Private WithEvents chkBrcd As New RepositoryItemCheckEdit
     Public oGdPictureImaging As New GdPictureImaging()
-    Dim replkpbarval As New RepositoryItemLookUpEdit
+    Private WithEvents replkpbarval As New RepositoryItemLookUpEdit
     Dim dtprofbarcd As New DataTable
     Dim dtScanBarcode_repository As New DataTable
 #End Region

@@ -376,10 +376,11 @@ namespace DevExpress.XtraEditors
             Properties.RaiseCloseUp(this, e);
             var f = form; form = null;
             f.Hide(); f.Controls.Clear(); f.Dispose();
-            if (e.AcceptValue) ChangeEditValue(e.Value, true);
+            if (e.AcceptValue) AcceptPopupValue(e.Value);
             Properties.RaiseClosed(this, new ClosedEventArgs(mode));
             FocusInner();
         }
+        protected virtual void AcceptPopupValue(object value) => ChangeEditValue(value, true);
         public void CancelPopup() => ClosePopup(PopupCloseMode.Cancel);
         public event CancelEventHandler QueryPopUp { add => Properties.QueryPopUp += value; remove => Properties.QueryPopUp -= value; }
         public event EventHandler Popup { add => Properties.Popup += value; remove => Properties.Popup -= value; }
@@ -413,6 +414,8 @@ namespace DevExpress.XtraEditors
         // A value typed or set that no item holds is still the combo box's value (an image combo box has no item then).
         public object SelectedItem { get { var i = SelectedIndex; return i >= 0 ? ItemList[i] : this is ImageComboBoxEdit ? null : EditValue; } set => SelectedIndex = ItemList.IndexOf(value); }
         protected virtual void RaiseSelected() => Properties.RaiseSelectedIndexChanged(this);
+        // an item picked in the drop-down is a change of the selected index, as a key or typed text is
+        protected override void AcceptPopupValue(object value) { var old = SelectedIndex; base.AcceptPopupValue(value); if (old != SelectedIndex) RaiseSelected(); }
         protected override Control CreatePopupContent() => list = MakeList(ItemList, SelectedIndex, Properties.DropDownRows);
         protected internal override object PopupResult() => list != null && list.SelectedIndex >= 0 ? ItemValue(list.SelectedIndex) : EditValue;
         protected override void OnBoxTextChanged()

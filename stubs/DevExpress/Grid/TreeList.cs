@@ -230,7 +230,7 @@ namespace DevExpress.XtraTreeList
             var a = new BeforeExpandEventArgs(n); BeforeExpand?.Invoke(this, a); e.Cancel = !a.CanExpand;
         }
         protected override void OnAfterCollapse(TreeViewEventArgs e) { base.OnAfterCollapse(e); var n = Wrap(e.Node); if (n != null) AfterCollapse?.Invoke(this, new NodeEventArgs(n)); }
-        protected override void OnMouseDown(MouseEventArgs e) { var n = GetNodeAt(e.X, e.Y); if (n != null && e.Button == MouseButtons.Right) SelectedNode = n; base.OnMouseDown(e); }
+        protected override void OnMouseDown(MouseEventArgs e) { var n = GetNodeAt(e.X, e.Y); if (n != null && (e.Button == MouseButtons.Right || e.Button == MouseButtons.Left)) SelectedNode = n; base.OnMouseDown(e); }
     }
 
     public class TreeListMultiSelection : IEnumerable<TreeListNode>
