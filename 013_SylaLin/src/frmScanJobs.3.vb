@@ -34,10 +34,11 @@ Partial Public Class frmScanJobs
                     ' yet. An existing choice is never overwritten.
                     If (blnscansetting_loaded AndAlso rdgFlSep.SelectedIndex < 0) OrElse (dtscanSetting.Rows.Count = 0 And scanid = "-1") Then
                         ' Index 0 is the option that uses spnBatBlnkPg, so only that input is
-                        ' enabled here.
+                        ' enabled here. Its 99 is set first: choosing index 0 copies it to the
+                        ' blank-page skipping of a scanner job.
+                        spnBatBlnkPg.EditValue = 99
                         rdgFlSep.SelectedIndex = 0
                         spnBatBlnkPg.Enabled = True
-                        spnBatBlnkPg.EditValue = 99
                         spnPgs.Enabled = False
                         popBarcode.Enabled = False
                         popADR.Enabled = False
