@@ -1,7 +1,8 @@
 Partial Public Class frmScanJobs
     ''' <summary>
-    ''' The values the barcode-value lookup of the profile mapping offers: the barcodes picked for the job
-    ''' (chkcmbBarcodes, comma-separated), each with its place as BARCODEID.
+    ''' The values the barcode-value lookup of the profile mapping offers: for each barcode picked for the job
+    ''' (chkcmbBarcodes, comma-separated) its place among the barcodes read on a page, "BarcodeN" as the scan reads
+    ''' BARCODE_VALUES, with N as BARCODEID.
     ''' </summary>
     Private Sub filldtScanBarcode_repository()
         dtScanBarcode_repository.Rows.Clear()
@@ -13,7 +14,7 @@ Partial Public Class frmScanJobs
         For Each v As String In CStr(chkcmbBarcodes.EditValue & "").Split(","c)
             If v.Trim <> "" Then
                 i += 1
-                dtScanBarcode_repository.Rows.Add(v.Trim, i)
+                dtScanBarcode_repository.Rows.Add("Barcode" & i, i)
             End If
         Next
         dtScanBarcode_repository.AcceptChanges()
