@@ -21,13 +21,15 @@ Public Class ScanJobDialogTests
 
     ' The scanner window started, its scan-job command pressed once; the dialog and the new-job dialog are handed to
     ' the handlers; the window is then handed to afterwards. The jobs made are removed at the end.
-    Private Shared Function Run(ByVal jobs As Action(Of frmScanJobs), ByVal newJob As String, Optional ByVal afterwards As Action(Of frmgdpict_scanner) = Nothing) As List(Of String)
+    Private Shared Function Run(ByVal jobs As Action(Of frmScanJobs), ByVal newJobs As String(), Optional ByVal afterwards As Action(Of frmgdpict_scanner) = Nothing) As List(Of String)
+        Dim made As Integer = 0
         Try
             Using b As New Boxes
                 ' after each sheet the station asks what next: scan more, until the folder is used up
                 b.On(Of frmdialogscan)(Sub(d) C(Of DevExpress.XtraEditors.SimpleButton)(d, "btnScanMore").PerformClick())
                 b.On(Of frmNewScanSettings)(Sub(d)
-                                                C(Of Control)(d, "txtnName").Text = newJob
+                                                C(Of Control)(d, "txtnName").Text = newJobs(made)
+                                                made += 1
                                                 C(Of DevExpress.XtraEditors.SimpleButton)(d, "btnOk").PerformClick()
                                             End Sub)
                 b.On(Of frmScanJobs)(Sub(d)
@@ -80,7 +82,7 @@ Public Class ScanJobDialogTests
                             C(Of DevExpress.XtraEditors.ComboBoxEdit)(d, "cmbSuffix").SelectedIndex = 1
                             C(Of DevExpress.XtraEditors.SimpleButton)(d, "btnSave").PerformClick()
                             saved = CStr(SqlServerFixture.Scalar("SELECT SCANNER + '|' + FILEFORMAT + '|' + CAST(FILE_SEPTR AS VARCHAR(5)) + '|' + [OPTION] + '|' + FILLING_MANUAL + '|' + DEF_FILE_NAME FROM SCAN_SETTING WHERE SCANSETTINGNAME='A4 pairs'"))
-                        End Sub, "A4 pairs",
+                        End Sub, {"A4 pairs"},
                         Sub(f)
                             Dim prof = C(Of ProfileProperty.ProfileProperty)(f, "PropProfSim")
                             C(Of DevExpress.XtraEditors.LookUpEdit)(prof, "lkpProfile").EditValue = "PF0001"
@@ -97,35 +99,39 @@ Public Class ScanJobDialogTests
         Assert.Equal("2,2", pages)
     End Sub
 
-    ' A second job, saved as made (manual filing), is edited: renamed, filed by a profile with a base location
-    ' mapping, saved again; then deleted. No box refuses a save.
+    ' A job filed by a profile (with a base location mapping) is saved; a second job, saved as made, files manually;
+    ' it is edited (renamed) and saved again, then deleted. No box refuses a save.
     <Fact>
-    Public Sub ASecondJobIsRenamedAndDeletedThroughTheDialog()
+    Public Sub ASecondJobIsSavedRenamedAndDeletedThroughTheDialog()
         Dim steps As New List(Of String)
         Using cn As New Data.SqlClient.SqlConnection(SqlServerFixture.ConnectionString)
             cn.Open()
             SqlServerFixture.Exec(cn, "INSERT INTO PROFILEPROPMAPPING (MAPID,PROFILEID,MAPPEDTO) VALUES (91,'PF0001','BASLOC')")
         End Using
-        Dim row = Function() CStr(SqlServerFixture.Scalar("SELECT COUNT(*) FROM SCAN_SETTING WHERE SCANSETTINGNAME LIKE 'A4 %'")) & " " &
-                                 SqlServerFixture.Scalar("SELECT MAX(SCANSETTINGNAME + '|' + FILLING_MANUAL + '|' + ISNULL(FILLING_PROFILE, '')) FROM SCAN_SETTING WHERE SCANSETTINGNAME LIKE 'A4 %'") & ""
+        Dim jobs = Function() String.Join(", ", SqlServerFixture.Scalar("SELECT COUNT(*) FROM SCAN_SETTING WHERE SCANSETTINGNAME LIKE 'A4 %'") & "",
+                                          SqlServerFixture.Scalar("SELECT MAX(SCANSETTINGNAME + '|' + FILLING_MANUAL + '|' + ISNULL(FILLING_PROFILE, '')) FROM SCAN_SETTING WHERE SCANSETTINGNAME LIKE 'A4 %' AND SCANSETTINGNAME <> 'A4 filed'") & "")
         Dim texts = Run(Sub(d)
-                            C(Of DevExpress.XtraEditors.SimpleButton)(d, "btnaddjob").PerformClick()
-                            C(Of DevExpress.XtraEditors.SimpleButton)(d, "btnSave").PerformClick()
-                            steps.Add(row())
-                            C(Of DevExpress.XtraEditors.SimpleButton)(d, "btneditjob").PerformClick()
-                            C(Of Control)(d, "txtscanjobs").Text = "A4 letters"
+                            Dim btn = Function(n As String) C(Of DevExpress.XtraEditors.SimpleButton)(d, n)
+                            btn("btnaddjob").PerformClick()
                             C(Of DevExpress.XtraEditors.RadioGroup)(d, "rdgFilling").SelectedIndex = 1
                             C(Of DevExpress.XtraEditors.LookUpEdit)(d, "lkpProfile").EditValue = "PF0001"
-                            C(Of DevExpress.XtraEditors.SimpleButton)(d, "btnSave").PerformClick()
-                            steps.Add(row())
-                            C(Of DevExpress.XtraEditors.SimpleButton)(d, "btndeljob").PerformClick()
-                            steps.Add(row())
-                        End Sub, "A4 filed")
+                            btn("btnSave").PerformClick()
+                            steps.Add(CStr(SqlServerFixture.Scalar("SELECT FILLING_MANUAL + '|' + FILLING_PROFILE FROM SCAN_SETTING WHERE SCANSETTINGNAME='A4 filed'")))
+                            btn("btnaddjob").PerformClick()
+                            btn("btnSave").PerformClick()
+                            steps.Add(jobs())
+                            btn("btneditjob").PerformClick()
+                            C(Of Control)(d, "txtscanjobs").Text = "A4 notes"
+                            btn("btnSave").PerformClick()
+                            steps.Add(jobs())
+                            btn("btndeljob").PerformClick()
+                            steps.Add(jobs())
+                        End Sub, {"A4 filed", "A4 letters"})
         Using cn As New Data.SqlClient.SqlConnection(SqlServerFixture.ConnectionString)
             cn.Open()
             SqlServerFixture.Exec(cn, "DELETE FROM PROFILEPROPMAPPING WHERE MAPID=91")
         End Using
-        Assert.Equal({"1 A4 filed|1|", "1 A4 letters|0|PF0001", "0 "}, steps.ToArray)
+        Assert.Equal({"0|PF0001", "2, A4 letters|1|", "2, A4 notes|1|", "1, "}, steps.ToArray)
         Assert.Empty(texts)
     End Sub
 End Class
