@@ -796,7 +796,7 @@ Partial Public Class frmServer
     End Sub
 
     ''' <summary>Online help opens the page of setup's "Server Help" shortcut (fmrser); the other help links open what they hold.</summary>
-    Private Sub lnkHelp_OpenLink(sender As Object, e As DevExpress.XtraEditors.Controls.OpenLinkEventArgs) Handles lnkOnlineHelp.OpenLink
+    Private Sub lnkHelp_OpenLink(sender As Object, e As DevExpress.XtraEditors.Controls.OpenLinkEventArgs) Handles lnkOnlineHelp.OpenLink, lnkClientConn.OpenLink, lnkFullText.OpenLink, lnkIndexingTrouble.OpenLink, lnkOpenSupportticket.OpenLink, lnkOthersRes.OpenLink, lnkWhatsnew.OpenLink
         e.Handled = True
         Try
             Process.Start("http://www.help-portal.example/redir/sb/OnlineHelp-SB.html")

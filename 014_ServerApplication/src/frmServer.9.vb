@@ -174,6 +174,12 @@ Partial Public Class frmServer
         End Try
     End Sub
 
+    ''' <summary>A click on the node already focused opens its tab again (the user may have left it by the tab headers).</summary>
+    Private Sub trvleft_MouseClick(sender As Object, e As MouseEventArgs) Handles trvleft.MouseClick
+        Dim hit As DevExpress.XtraTreeList.TreeListHitInfo = trvleft.CalcHitInfo(e.Location)
+        If hit.Node IsNot Nothing AndAlso hit.Node Is trvleft.FocusedNode Then trvleft_FocusedNodeChanged(trvleft, New FocusedNodeChangedEventArgs(Nothing, hit.Node))
+    End Sub
+
     ''' <summary>
     ''' Selects the first tab page whose Tag equals the given tag. If no page matches, the current
     ''' page stays selected and nothing is reported.

@@ -56,11 +56,11 @@ namespace Microsoft.Win32.TaskScheduler
 
     public sealed class ActionCollection : Collection<Action> { }
 
-    public enum TaskLogonType { S4U = 2, InteractiveToken = 3 }
+    public enum TaskLogonType { None = 0, Password = 1, S4U = 2, InteractiveToken = 3, Group = 4, ServiceAccount = 5, InteractiveTokenOrPassword = 6 }
 
-    public enum TaskRunLevel { Highest = 1 }
+    public enum TaskRunLevel { LUA = 0, Highest = 1 }
 
-    public enum TaskInstancesPolicy { Parallel = 0, IgnoreNew = 2 }
+    public enum TaskInstancesPolicy { Parallel = 0, Queue = 1, IgnoreNew = 2, StopExisting = 3 }
 
-    public enum TaskCreation { CreateOrUpdate = 6 }
+    public enum TaskCreation { Create = 2, Update = 4, CreateOrUpdate = 6, Disable = 8, DontAddPrincipalAce = 16, IgnoreRegistrationTriggers = 32 }
 }
