@@ -191,6 +191,11 @@ Partial Public Class dvEForms
         End Try
     End Sub
 
+    ''' <summary>Step 1's Next: the form's fields page.</summary>
+    Private Sub btnNextGeneral_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnNextGeneral.Click
+        Me.tcEForms.SelectedTabPage = tpFormTemplate
+    End Sub
+
     Private Sub btnNext2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnNext2.Click
         Try
             Me.tcEForms.SelectedTabPage = tpOtherSettings

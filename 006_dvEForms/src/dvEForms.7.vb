@@ -34,7 +34,7 @@ Imports GalbeRio
 Partial Public Class dvEForms
     Inherits System.Windows.Forms.UserControl
 
-    Private Sub btnFinalSave_Click(sender As Object, e As EventArgs) Handles btnFinalSave.Click
+    Private Sub btnFinalSave_Click(sender As Object, e As EventArgs) Handles btnFinalSave.Click, btnSave.Click
         Try
 
             Dim strVersionNo As String = ""

@@ -101,9 +101,8 @@ Public Class frmDocProp
 
             caption = Me.txtFieldName.Text.Trim
             value = Me.txtValue.Text.Trim
-            ' The spin editor is integer-only and limited to 1–10, so its text parses as a whole
-            ' number.
-            lineNumber = CInt(Me.spinRowHeight.Text.Trim)
+            ' The spin editor is integer-only and limited to 1–10; an emptied box reads as its value.
+            lineNumber = CInt(Me.spinRowHeight.Value)
             Hint = Me.txtHint.Text.Trim
             isMandatory = Me.chkMandatoryField.Checked
             ' This stays -1 when no size is picked, as for any field other than a memo box.

@@ -322,6 +322,7 @@ Partial Class frmAutoEmail
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.Name = "frmAutoEmail"
+        Me.KeyPreview = True
         CType(Me.BarManager1, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.RepositoryItemTextEdit2, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.RepositoryItemTextEdit3, System.ComponentModel.ISupportInitialize).EndInit()

@@ -36,6 +36,10 @@ Public Class frmAutoEmail
         End Try
 
     End Sub
+    ''' <summary>Escape closes the wizard without saving (KeyPreview is on, so it reaches the form from any box).</summary>
+    Private Sub frmAutoEmail_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+        If e.KeyCode = Keys.Escape Then Me.Close()
+    End Sub
     ''' <summary>
     ''' jobId defaults to 0 when no existing job is given.
     ''' </summary>

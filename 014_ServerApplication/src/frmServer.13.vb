@@ -1442,6 +1442,7 @@ Partial Public Class frmServer
     ''' <summary>Marks the ticked certificates revoked (STATUS 2), as frmCertificateConfig's revoke does in the database.</summary>
     Private Sub btnRevokeCert_Click(sender As Object, e As EventArgs) Handles btnRevokeCert.Click
         Try
+            If gdDigCert_Current.DataSource Is Nothing Then Exit Sub
             Dim rows As DataRow() = CType(gdDigCert_Current.DataSource, DataTable).Select("SELECT=True")
             If rows.Length = 0 OrElse XtraMessageBox.Show(Message("SG12"), strDVTitleServer, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then Exit Sub
             For Each dr As DataRow In rows

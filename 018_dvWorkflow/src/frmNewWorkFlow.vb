@@ -874,11 +874,8 @@ Public Class frmNewWorkFlow
                     ' "X" becomes "E" so a step changed in the dialog is updated on save. "N"
                     ' stays "N" so a step that was never saved is still inserted.
                     If ws.TRANSTYPE = "X" Then ws.TRANSTYPE = "E"
-                    ' The edited step is removed by STEPID and added again at the end of Steps.
-                    ' Its list position changes, but the grid sorts by ORDERNO, so the order on
-                    ' screen stays the same.
-                    objWorkflow.Steps.Remove(objWorkflow.Steps.Find(Function(m As JalraVex.MelranexWorkflow.WFSteps) m.STEPID = ws.STEPID))
-                    objWorkflow.Steps.Add(ws)
+                    ' The edited step takes its own place in Steps again.
+                    objWorkflow.Steps(objWorkflow.Steps.FindIndex(Function(m As JalraVex.MelranexWorkflow.WFSteps) m.STEPID = ws.STEPID)) = ws
                     FillStep()
                     blnDoneChanges = True
                 End If

@@ -383,7 +383,6 @@ Partial Class obveFen
         Me.btnSetSchedule.Size = New System.Drawing.Size(96, 23)
         Me.btnSetSchedule.Text = "Schedule"
         Me.btnSetSchedule.Visible = False
-        Me.btnNext.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnNext.Location = New System.Drawing.Point(668, 520)
         Me.btnNext.Name = "btnNext"
         Me.btnNext.Size = New System.Drawing.Size(80, 23)
@@ -535,12 +534,10 @@ Partial Class obveFen
         Me.btnInsert.Name = "btnInsert"
         Me.btnInsert.Size = New System.Drawing.Size(178, 23)
         Me.btnInsert.Text = "Insert"
-        Me.btnPrevious.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnPrevious.Location = New System.Drawing.Point(582, 520)
         Me.btnPrevious.Name = "btnPrevious"
         Me.btnPrevious.Size = New System.Drawing.Size(80, 23)
         Me.btnPrevious.Text = "< Previous"
-        Me.btnSave.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnSave.Location = New System.Drawing.Point(668, 520)
         Me.btnSave.Name = "btnSave"
         Me.btnSave.Size = New System.Drawing.Size(80, 23)

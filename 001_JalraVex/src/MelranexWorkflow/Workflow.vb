@@ -283,10 +283,12 @@ Namespace MelranexWorkflow
 
         Friend Sub Fill(ByVal dr As DataRow)
             FillFromRow(Me, dr)
+            TRANSTYPE = "X" ' a stored step: the editors mark it "E" when changed, "N" only new ones
             STEPTRANSITIONS = New List(Of WFStepTransitions)
             For Each drT As DataRow In QueryTable("SELECT * FROM WFSTEPTRANSITIONS WHERE STEPID=@STEPID ORDER BY ORDERNO", "STEPID", STEPID).Rows
                 Dim objTrans As New WFStepTransitions
                 FillFromRow(objTrans, drT)
+                objTrans.TRANSTYPE = "X"
                 STEPTRANSITIONS.Add(objTrans)
             Next
         End Sub
