@@ -176,6 +176,11 @@ Partial Public Class frmServer
         FillReport(If(byCabinet, My.Resources.NewFilesAddedbyCabinet, My.Resources.NewFilesaddedbyUser), "SELECT " & group & ", C.FILENAME, C.FILECREATEDDATE FROM CONTAINER C LEFT JOIN USERMASTER U ON U.USERID = C.OWNERID WHERE" & FileCond & " AND C.FILECREATEDDATE >= @FROMDATE AND C.FILECREATEDDATE < @TODATE ORDER BY 1, C.FILENAME", range, New ArrayList From {"FROMDATE", "TODATE"}, New ArrayList From {f, t.AddDays(1)})
     End Sub
 
+    ''' <summary>Export to: the export menu (CSV, XLS, XLSX, PDF, XML, report) under the button.</summary>
+    Private Sub btnExportTo_Click(sender As Object, e As EventArgs) Handles btnExportTo.Click
+        popupExporTo.ShowPopup(btnExportTo.PointToScreen(New Point(0, btnExportTo.Height)))
+    End Sub
+
     ''' <summary>The report menu's items: the shown report's print preview, or its rows written to a file.</summary>
     Private Sub btnReport_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnReport.ItemClick
         If grdReport.DataSource IsNot Nothing Then Grid_Print(grdReport, strReportCaption)

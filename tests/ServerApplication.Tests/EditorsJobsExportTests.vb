@@ -76,6 +76,21 @@ Public Class EditorsJobsExportTests
         End Using
     End Function
 
+    ' Backup: the full backup's schedule registers its task running dvScheduleBackup.exe \F; Cancel removes it.
+    <Fact>
+    Public Sub FullBackupIsScheduledAndRemoved()
+        Dim f As frmServer = Open("frmServer_trvLeft_Node19")
+        GetType(frmServer).GetMethod("btnFullbackup_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f, EventArgs.Empty})
+        Using ts As New TaskService
+            Dim act As ExecAction = CType(ts.GetTask("MelranexSB Full Backup").Definition.Actions(0), ExecAction)
+            Assert.EndsWith("dvScheduleBackup.exe""", act.Path)
+            Assert.Equal("\F", act.Arguments)
+        End Using
+        GetType(frmServer).GetMethod("btnCancelMain_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f, EventArgs.Empty})
+        Assert.False(TaskExists("MelranexSB Full Backup"))
+        f.Dispose()
+    End Sub
+
     <Fact>
     Public Sub EmailJobIsAddedEditedAndDeletedWithItsTask()
         Dim f As frmServer = Open("frmServer_trvLeft_Node38")

@@ -61,6 +61,23 @@ Public Class WorkflowTests
         End Using
     End Sub
 
+    ' A saved workflow opened for editing saves again: its stored steps are not inserted a second time.
+    <Fact>
+    Public Sub EditsASavedWorkflowWithoutDuplicatingItsSteps()
+        Using New Boxes(DialogResult.OK)
+            Host()
+            Save(OneStep(), "Leave requests")
+            Dim id As String = CStr(SqlServerFixture.Scalar("SELECT WFID FROM WFMASTER WHERE WFNAME = N'Leave requests'"))
+            Dim f As New frmNewWorkFlow(frmNewWorkFlow.OpenMode.EditEntry, New Workflow(id))
+            f.LoadNewWorkflow()
+            CType(Member(f, "txtWFName"), Control).Text = "Leave requests 2"
+            f.cmdSave_Click(Nothing, Nothing)
+            Assert.Equal(DialogResult.OK, f.DialogResult)
+            Assert.Equal(1, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM WFSTEPS WHERE WFID = '" & id & "'")))
+            Assert.Equal("Leave requests 2", CStr(SqlServerFixture.Scalar("SELECT WFNAME FROM WFMASTER WHERE WFID = '" & id & "'")))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub RefusesAWorkflowWithNoStep()
         Using b As New Boxes(DialogResult.Cancel)
