@@ -553,6 +553,7 @@ Partial Public Class frmServer
             ' "D:\Store\DVSB Data" is shown as "D:\Store". A value without "\" makes Substring
             ' throw, and that is logged.
             txtDocsLocation1.Text = RepoLocation.Substring(0, RepoLocation.LastIndexOf("\"))
+            txtRepository.Text = RepoLocation
             lblP12.Text = sqlVersion()
             ' "SERVER\INST" is split into server "SERVER" and instance "INST". A name without "\"
             ' is shown as both server and instance.
@@ -1561,6 +1562,44 @@ Partial Public Class frmServer
     Private Sub gvEForms_MouseUp(sender As Object, e As MouseEventArgs) Handles gvEForms.MouseUp
         btnEditEForm.Enabled = gvEForms.FocusedRowHandle >= 0
         btnDeleteEForm.Enabled = btnEditEForm.Enabled
+    End Sub
+
+    ''' <summary>The repository database's full-text search state (IsFullTextEnabled) beside the button that turns it the other way.</summary>
+    Private Sub ShowFullTextStatus()
+        Try
+            Dim enabled As Boolean = CInt(objDB.cmdExecuteScalar("SELECT DATABASEPROPERTYEX(DB_NAME(), 'IsFullTextEnabled')", True)) = 1
+            lblEnableDisable.Text = If(enabled, My.Resources.Full_Text_Lbl_Enable1, My.Resources.Full_Text_Lbl_Disable1)
+            cmdEnableDisable.Text = If(enabled, My.Resources.Full_Text_Lbl_Enable2, My.Resources.Full_Text_Lbl_Disable2)
+            cmdEnableDisable.Tag = enabled
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub cmdEnableDisable_Click(sender As Object, e As EventArgs) Handles cmdEnableDisable.Click
+        Try
+            objDB.cmdExecuteNonQuery("EXEC sp_fulltext_database @action", New ArrayList From {"action"}, New ArrayList From {If(CBool(cmdEnableDisable.Tag), "disable", "enable")})
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+        ShowFullTextStatus()
+    End Sub
+
+    ''' <summary>Rebuilds the repository's full-text catalogs.</summary>
+    Private Sub cmdRebuild_Click(sender As Object, e As EventArgs) Handles cmdRebuild.Click
+        Try
+            WaitCursor()
+            For Each dr As DataRow In objDB.cmdDataTable("SELECT name FROM sys.fulltext_catalogs").Rows
+                objDB.cmdExecuteNonQuery("ALTER FULLTEXT CATALOG [" & CStr(dr(0)).Replace("]", "]]") & "] REBUILD")
+            Next
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        Finally
+            DefaultCursorSB()
+        End Try
     End Sub
 
     ''' <summary>The document types the SQL Server full-text search has filters for.</summary>

@@ -96,6 +96,7 @@ Partial Public Class frmServer
                 Case My.Resources.frmServer_trvLeft_Node23
                     selectTab("FS")
                     FillDocTypes()
+                    ShowFullTextStatus()
                 Case My.Resources.frmServer_trvLeft_Node21
                     selectTab("RT")
                 Case My.Resources.frmServer_trvLeft_Node32

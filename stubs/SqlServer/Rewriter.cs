@@ -280,7 +280,7 @@ namespace SqlServerStandIn
                 case "ERROR_STATE": return "1";
                 case "ERROR_LINE": return "1";
                 case "ERROR_PROCEDURE": return "NULL";
-                case "DATABASEPROPERTYEX": return "(CASE upper(" + A(1) + ") WHEN 'COLLATION' THEN 'SQL_Latin1_General_CP1_CI_AS' WHEN 'STATUS' THEN 'ONLINE' WHEN 'RECOVERY' THEN 'SIMPLE' WHEN 'USERACCESS' THEN 'MULTI_USER' WHEN 'ISFULLTEXTENABLED' THEN 1 END)";
+                case "DATABASEPROPERTYEX": return "(CASE upper(" + A(1) + ") WHEN 'COLLATION' THEN 'SQL_Latin1_General_CP1_CI_AS' WHEN 'STATUS' THEN 'ONLINE' WHEN 'RECOVERY' THEN 'SIMPLE' WHEN 'USERACCESS' THEN 'MULTI_USER' WHEN 'ISFULLTEXTENABLED' THEN tsql_fulltext(" + A(0) + ") END)";
                 case "SERVERPROPERTY": return "(CASE upper(" + A(0) + ") WHEN 'PRODUCTVERSION' THEN '16.0.1000.6' WHEN 'COLLATION' THEN 'SQL_Latin1_General_CP1_CI_AS' WHEN 'EDITION' THEN 'Express Edition (64-bit)' WHEN 'SERVERNAME' THEN 'STANDIN' WHEN 'MACHINENAME' THEN 'STANDIN' WHEN 'ISFULLTEXTINSTALLED' THEN 1 END)";
                 case "FULLTEXTSERVICEPROPERTY": return "1";
                 case "DM_FTS_INDEX_KEYWORDS": return "(SELECT NULL AS display_term, 0 AS keyword, 0 AS column_id, 0 AS document_count WHERE 0)";

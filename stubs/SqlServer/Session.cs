@@ -123,6 +123,7 @@ namespace SqlServerStandIn
             Conn.CreateFunction("tsql_convert", (object[] a) => Fn.Convert(a), true);
             Conn.CreateFunction("tsql_objid", (string n) => Fn.ObjId(n), true);
             Conn.CreateFunction("tsql_object_id", (string n) => ObjectId(n));
+            Conn.CreateFunction("tsql_fulltext", (string db) => FullTextOff.Contains(db ?? Db) ? 0L : 1L);
             Conn.CreateFunction("tsql_dblist", () => "[" + string.Join(",", Directory.GetFiles(Program.DataDir, "*.db").Select(x => "\"" + Path.GetFileNameWithoutExtension(x) + "\"")) + "]");
             Conn.CreateFunction("tsql_db_id", (string n) => { var l = Directory.GetFiles(Program.DataDir, "*.db").Select(Path.GetFileNameWithoutExtension).ToList(); int i = l.FindIndex(x => x.Equals(n, StringComparison.OrdinalIgnoreCase)); return i < 0 ? null : (object)(long)(i + 1); });
             Conn.CreateFunction("tsql_db_name", (long i) => Directory.GetFiles(Program.DataDir, "*.db").Select(Path.GetFileNameWithoutExtension).ElementAtOrDefault((int)i - 1));
@@ -153,6 +154,7 @@ namespace SqlServerStandIn
             "sys_master_files AS SELECT key + 1 AS database_id, value COLLATE NOCASE AS name, 'ROWS' AS type_desc, tsql_dbfile(value) AS physical_name FROM json_each(tsql_dblist())",
             "sys_sysprocesses AS SELECT 51 AS spid, 1 AS dbid, 'sa' AS loginame, 'localhost' AS hostname, '' AS program_name, 'runnable' AS status WHERE 0",
             "sysprocesses AS SELECT * FROM sys_sysprocesses",
+            "sys_fulltext_catalogs AS SELECT 'DVSBCatalog' AS name, 5 AS fulltext_catalog_id, 1 AS is_default",
             "sys_fulltext_document_types AS SELECT '.txt' AS document_type, NULL AS class_id, '' AS path, '' AS version, 'SQL Server stand-in (plain text)' AS manufacturer",
             "sys_servers AS SELECT 'STANDIN' AS name, 0 AS server_id, 'SQL Server' AS product",
             "sys_server_principals AS SELECT 'sa' AS name, 1 AS principal_id, 'S' AS type WHERE 0",
@@ -248,6 +250,7 @@ namespace SqlServerStandIn
             return ps.Where(p => p.Output).Select(p => new Param { Name = p.Name, Value = f.Vars[p.Name].V }).ToList();
         }
 
+        static readonly HashSet<string> FullTextOff = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
         static readonly HashSet<string> NoopProcs = new HashSet<string>("SP_CONFIGURE SP_ADDSRVROLEMEMBER SP_ADDLOGIN SP_GRANTDBACCESS SP_ADDUSER SP_ADDROLEMEMBER SP_DEFAULTDB SP_PASSWORD SP_DBOPTION SP_FULLTEXT_DATABASE SP_FULLTEXT_CATALOG SP_FULLTEXT_TABLE SP_FULLTEXT_COLUMN SP_CHANGE_USERS_LOGIN SP_DROPLOGIN SP_DROPUSER SP_DROPSRVROLEMEMBER SP_CHANGEDBOWNER SP_DBCMPTLEVEL SP_GRANTLOGIN SP_DENYLOGIN SP_SETAPPROLE SP_RESET_CONNECTION SP_UPDATESTATS SP_RECOMPILE SP_REFRESHVIEW SP_DETACH_DB SP_ATTACH_DB SP_SERVEROPTION SP_ADDEXTENDEDPROPERTY SP_MSFOREACHTABLE".Split(' '));
 
         public List<Param> ExecProcRpc(string name, List<Param> ps, IResults r, out int rc)
@@ -272,6 +275,11 @@ namespace SqlServerStandIn
             var rt = Routine(name);
             if (rt == null || rt.Kind != "P")
             {
+                // a database's full-text search switched by sp_fulltext_database 'enable'/'disable' (read by DATABASEPROPERTYEX)
+                if (name.Equals("SP_FULLTEXT_DATABASE", StringComparison.OrdinalIgnoreCase) && args.Count > 0)
+                {
+                    if (string.Equals(Convert.ToString(args[0].val), "disable", StringComparison.OrdinalIgnoreCase)) FullTextOff.Add(Db); else FullTextOff.Remove(Db);
+                }
                 if (NoopProcs.Contains(name.ToUpperInvariant())) return outs;
                 throw new SqlError(2812, "Could not find stored procedure '" + name + "'.");
             }

@@ -275,6 +275,21 @@ Public Class OperationsTests
         f.Dispose()
     End Sub
 
+    ' Full-text search: Disable and Enable switch the repository's full-text search through the SQL stand-in, the label
+    ' telling its state; Rebuild rebuilds its catalog.
+    <Fact>
+    Public Sub FullTextSearchIsSwitchedOffAndOnAndRebuilt()
+        Dim f As frmServer = Open()
+        GoTo_(f, "frmServer_trvLeft_Node23")
+        Assert.Equal({"Full-text search is enabled.", "Disable"}, {C(Of Control)(f, "lblEnableDisable").Text, C(Of Control)(f, "cmdEnableDisable").Text})
+        Click(f, "cmdEnableDisable")
+        Assert.Equal({"Full-text search is disabled.", "Enable"}, {C(Of Control)(f, "lblEnableDisable").Text, C(Of Control)(f, "cmdEnableDisable").Text})
+        Click(f, "cmdEnableDisable")
+        Assert.Equal(1, CInt(SqlServerFixture.Scalar("SELECT DATABASEPROPERTYEX(DB_NAME(), 'IsFullTextEnabled')")))
+        Click(f, "cmdRebuild")
+        f.Dispose()
+    End Sub
+
     ' 8. User Connections: the tab lists the users logged in; Delete ends the chosen one's connection.
     <Fact>
     Public Sub ConnectionsListLoggedInUsersAndDeleteEndsOne()
