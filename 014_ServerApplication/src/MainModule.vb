@@ -209,8 +209,8 @@ Partial Module MainModule
             Dim colcert, colcertSelect As X509Certificate2Collection
             colcert = New X509Certificate2Collection
             certToverify = New X509Certificate2(X509Certificate.CreateFromCertFile(cert))
-            ' FriendlyName is set before Add so the stored entry carries this name.
-            certToverify.FriendlyName = "MelraNex Root CA"
+            ' FriendlyName (a Windows store's name; Unix has none) is set before Add so the stored entry carries this name.
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then certToverify.FriendlyName = "MelraNex Root CA"
             colcertSelect = StoreRoot.Certificates.Find(X509FindType.FindByThumbprint, certToverify.Thumbprint.ToString, True)
 
             StoreRoot.Add(certToverify)
@@ -224,7 +224,7 @@ Partial Module MainModule
             StoreRoot.Open(OpenFlags.ReadWrite)
 
             CACert = New X509Certificate2(X509Certificate.CreateFromCertFile(cert))
-            CACert.FriendlyName = "MelraNex Document Signing CA"
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then CACert.FriendlyName = "MelraNex Document Signing CA"
             StoreRoot.Add(CACert)
             StoreRoot.Close()
 
@@ -233,7 +233,7 @@ Partial Module MainModule
             StoreRoot = New X509Store(StoreName.CertificateAuthority, StoreLocation.LocalMachine)
             StoreRoot.Open(OpenFlags.ReadWrite)
             certToverify = New X509Certificate2(X509Certificate.CreateFromCertFile(cert))
-            certToverify.FriendlyName = "MelraNex DS Trial"
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then certToverify.FriendlyName = "MelraNex DS Trial"
             ' With validOnly True, Find returns only certificates that pass chain validation. A
             ' copy already in the store that fails validation counts as absent, and the file's
             ' certificate is added.

@@ -106,28 +106,28 @@ Public Class frmAddDigCert
                 ' Subject tokens are matched by prefix: C but not CN, S, L, and O but not OU.
                 ' Surrounding quotes on a value are stripped before use.
                 If strTk.Trim.StartsWith("C") And Not strTk.Trim.StartsWith("CN") Then
-                    Dim tempval As String = strTk.Trim.Substring(strTk.IndexOf("=") + 1)
+                    Dim tempval As String = strTk.Trim.Substring(strTk.Trim.IndexOf("=") + 1)
                     If tempval.Trim.StartsWith("""") And tempval.Trim.EndsWith("""") Then
                         tempval = tempval.Trim.Substring(1, tempval.Length - 2)
                     End If
                     lkpCountryName.EditValue = tempval
                 End If
                 If strTk.Trim.StartsWith("S") Then
-                    Dim tempval As String = strTk.Trim.Substring(strTk.IndexOf("=") + 1)
+                    Dim tempval As String = strTk.Trim.Substring(strTk.Trim.IndexOf("=") + 1)
                     If tempval.Trim.StartsWith("""") And tempval.Trim.EndsWith("""") Then
                         tempval = tempval.Trim.Substring(1, tempval.Length - 2)
                     End If
                     txtState.Text = tempval
                 End If
                 If strTk.Trim.StartsWith("L") Then
-                    Dim tempval As String = strTk.Trim.Substring(strTk.IndexOf("=") + 1)
+                    Dim tempval As String = strTk.Trim.Substring(strTk.Trim.IndexOf("=") + 1)
                     If tempval.Trim.StartsWith("""") And tempval.Trim.EndsWith("""") Then
                         tempval = tempval.Trim.Substring(1, tempval.Length - 2)
                     End If
                     txtCity.Text = tempval
                 End If
                 If strTk.Trim.StartsWith("O") And Not strTk.Trim.StartsWith("OU") Then
-                    Dim tempval As String = strTk.Trim.Substring(strTk.IndexOf("=") + 1)
+                    Dim tempval As String = strTk.Trim.Substring(strTk.Trim.IndexOf("=") + 1)
                     If tempval.Trim.StartsWith("""") And tempval.Trim.EndsWith("""") Then
                         tempval = tempval.Trim.Substring(1, tempval.Length - 2)
                     End If
@@ -389,7 +389,7 @@ Public Class frmAddDigCert
                 Dim P As New Process
                 P.EnableRaisingEvents = True
                 P.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
-                P.StartInfo.FileName = """" & Application.StartupPath & "\DVCERTS\openssl.exe"""
+                P.StartInfo.FileName = Application.StartupPath & "\DVCERTS\openssl.exe"
                 ' Relative paths resolve against the process's current directory, not StartupPath,
                 ' because WorkingDirectory is left unset. The config read is whatever
                 ' EndUserConfig.txt the last run left, since this runs before
@@ -451,7 +451,7 @@ Public Class frmAddDigCert
                 Dim P As New Process
                 P.EnableRaisingEvents = True
                 P.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
-                P.StartInfo.FileName = """" & Application.StartupPath & "\DVCERTS\openssl.exe"""
+                P.StartInfo.FileName = Application.StartupPath & "\DVCERTS\openssl.exe"
                 If Not blnFromOutside Then
                     ' Key size matches default_bits in the config. In form mode the file names are
                     ' fixed, so only one issuance at a time can use DVCERTS.
@@ -504,7 +504,7 @@ Public Class frmAddDigCert
             Dim P As New Process
             P.EnableRaisingEvents = True
             P.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
-            P.StartInfo.FileName = """" & Application.StartupPath & "\DVCERTS\openssl.exe"""
+            P.StartInfo.FileName = Application.StartupPath & "\DVCERTS\openssl.exe"
             If Not blnFromOutside Then
                 P.StartInfo.Arguments = "req -new -key """ & Application.StartupPath & "\DVCERTS\eu.key"" -out """ & Application.StartupPath & "\DVCERTS\eu.csr"" -config  """ & strEUconfig & """"
             Else
@@ -549,7 +549,7 @@ Public Class frmAddDigCert
             Dim P As New Process
             P.EnableRaisingEvents = True
             P.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
-            P.StartInfo.FileName = """" & Application.StartupPath & "\DVCERTS\openssl.exe"""
+            P.StartInfo.FileName = Application.StartupPath & "\DVCERTS\openssl.exe"
             If Not blnFromOutside Then
                 P.StartInfo.Arguments = "x509 -req -days " & validtill.ToString & " -in """ & Application.StartupPath & "\DVCERTS\eu.csr " & """ -CA """ & Application.StartupPath & "\DVCERTS\CoCA.CRT""" & " -CAkey """ & Application.StartupPath & "\DVCERTS\CoCA.key""" & " -out """ & Application.StartupPath & "\DVCERTS\eu.crt""" & " -CAserial """ & Application.StartupPath & "\DVCERTS\CoCAserial.txt"""
             Else
@@ -595,7 +595,7 @@ Public Class frmAddDigCert
                 Dim P As New Process
                 P.EnableRaisingEvents = True
                 P.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
-                P.StartInfo.FileName = """" & Application.StartupPath & "\DVCERTS\openssl.exe"""
+                P.StartInfo.FileName = Application.StartupPath & "\DVCERTS\openssl.exe"
                 If Not blnFromOutside Then
                     ' ca signs the CSR again and overwrites eu.crt. Unlike the x509 step, it
                     ' records the certificate in the index file named in the config, and the later
@@ -637,15 +637,15 @@ Public Class frmAddDigCert
                 Dim P As New Process
                 P.EnableRaisingEvents = True
                 P.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
-                P.StartInfo.FileName = """" & Application.StartupPath & "\DVCERTS\openssl.exe"""
+                P.StartInfo.FileName = Application.StartupPath & "\DVCERTS\openssl.exe"
                 If Not blnFromOutside Then
                     ' The -password here and the PSWD value in SAVECERT must be the same string,
                     ' or the stored bundle cannot be opened with the stored password. Quotes are
                     ' removed from the friendly name because the name is itself quoted on the
                     ' command line.
-                    P.StartInfo.Arguments = "pkcs12 -export -in """ & Application.StartupPath & "\DVCERTS\eu.crt" & """ -inkey """ & Application.StartupPath & "\DVCERTS\eu.key" & """ -name """ & txtIssuedto.Text.Trim.Replace("""", "") & """" & " -password pass:PFX_PASSWORD" & " -CAfile """ & Application.StartupPath & "\DVCERTS\AllCert.crt" & """ -out """ & Application.StartupPath & "\DVCERTS\eu.pfx " & """"
+                    P.StartInfo.Arguments = "pkcs12 -export -in """ & Application.StartupPath & "\DVCERTS\eu.crt" & """ -inkey """ & Application.StartupPath & "\DVCERTS\eu.key" & """ -name """ & txtIssuedto.Text.Trim.Replace("""", "") & """" & " -password pass:ybD7mChlx423" & " -CAfile """ & Application.StartupPath & "\DVCERTS\AllCert.crt" & """ -out """ & Application.StartupPath & "\DVCERTS\eu.pfx " & """"
                 Else
-                    P.StartInfo.Arguments = "pkcs12 -export -in """ & Application.StartupPath & "\DVCERTS\" & icntr & "\eu.crt" & """ -inkey """ & Application.StartupPath & "\DVCERTS\" & icntr & "\eu.key" & """ -name """ & txtIssuedto.Text.Trim.Replace("""", "") & """" & " -password pass:PFX_PASSWORD" & " -CAfile """ & Application.StartupPath & "\DVCERTS\AllCert.crt" & """ -out """ & Application.StartupPath & "\DVCERTS\" & icntr & "\eu.pfx " & """"
+                    P.StartInfo.Arguments = "pkcs12 -export -in """ & Application.StartupPath & "\DVCERTS\" & icntr & "\eu.crt" & """ -inkey """ & Application.StartupPath & "\DVCERTS\" & icntr & "\eu.key" & """ -name """ & txtIssuedto.Text.Trim.Replace("""", "") & """" & " -password pass:ybD7mChlx423" & " -CAfile """ & Application.StartupPath & "\DVCERTS\AllCert.crt" & """ -out """ & Application.StartupPath & "\DVCERTS\" & icntr & "\eu.pfx " & """"
                 End If
 
                 P.StartInfo.UseShellExecute = False
@@ -826,7 +826,7 @@ Public Class frmAddDigCert
             arrflddatasize.Add(jpegDataPfx.Length)
 
             arrfldnames.Add("PSWD")
-            arrfldvalues.Add("PFX_PASSWORD")
+            arrfldvalues.Add("ybD7mChlx423")
             arrfldset.Add(1)
             arrflddatatype.Add(SqlDbType.NVarChar)
             arrflddatasize.Add(12)
