@@ -210,7 +210,7 @@ Partial Public Class dvEForms
                         Dim itemsForm As New frmItems(CStr(navItem.Item.Tag), 0, navItem.Caption)
                         itemsForm.formName = navItem.Caption
                         itemsForm.dtForSameNameCheck = dtChild.Copy()
-                        If itemsForm.ShowDialog() = DialogResult.OK Then
+                        If itemsForm.ShowDialog(Me.FindForm()) = DialogResult.OK Then
                             row("ID") = i
                             row("CHILDID") = dtChild.Rows.Count
                             row("NAME") = itemsForm.caption

@@ -63,7 +63,7 @@ Partial Public Class dvEForms
             ' below.
             Dim fVerion As New frmVersion(IIf((Mode = FormOpenMode.NewMode), 0, 1), previousVersionNo, "")
             ' Cancelling the version dialog ends the save before anything is written.
-            If fVerion.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If fVerion.ShowDialog(Me.FindForm()) = Windows.Forms.DialogResult.OK Then
                 blnFlag = fVerion.blnCreateVersion
                 If blnFlag = True Then
                     strVersionNote = fVerion.versionNote

@@ -286,7 +286,7 @@ Partial Public Class frmAddProfile
         End Try
     End Sub
 
-    Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
+    Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click, cmdCreateProfile.Click
         Save_Data()
     End Sub
 

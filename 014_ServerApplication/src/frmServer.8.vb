@@ -138,6 +138,11 @@ Partial Public Class frmServer
         FillReport(lblOwnerwiseReport.Text, "SELECT C.FILENAME, DBO.NAMEPATH(C.FILEID, 'N') AS LOCATION, U.USERNAME FROM CONTAINER C JOIN USERMASTER U ON U.USERID = C.OWNERID WHERE" & FileCond & If(owners = "", "", " AND C.OWNERID" & owners) & " ORDER BY U.USERNAME, C.FILENAME", "", names, values)
     End Sub
 
+    ''' <summary>The versions row's label takes the user to its count box.</summary>
+    Private Sub lblVersions_Click(sender As Object, e As EventArgs) Handles lblVersions.Click
+        spnVersion.Focus()
+    End Sub
+
     Private Sub btnVersionReport_Click(sender As Object, e As EventArgs) Handles btnVersionReport.Click
         FillReport(lblVersions.Text & " " & CInt(spnVersion.Value), "SELECT C.FILENAME, DBO.NAMEPATH(C.FILEID, 'N') AS LOCATION, C.VERSIONS FROM CONTAINER C WHERE" & FileCond & " AND C.VERSIONS > @VERSIONS ORDER BY C.VERSIONS DESC, C.FILENAME", "", New ArrayList From {"VERSIONS"}, New ArrayList From {CInt(spnVersion.Value)})
     End Sub

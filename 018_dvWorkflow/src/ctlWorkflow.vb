@@ -91,7 +91,7 @@ Public Class ctlWorkflow
     Private Sub btnNew_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnNew.Click
         Try
             Dim frm As New frmNewWorkFlow(frmNewWorkFlow.OpenMode.NewEntry)
-            If frm.ShowDialog() = DialogResult.OK Then FillWorkflow()
+            If frm.ShowDialog(Me.FindForm()) = DialogResult.OK Then FillWorkflow()
             frm.Dispose()
         Catch ex As Exception
             LogError(ex)
@@ -125,7 +125,7 @@ Public Class ctlWorkflow
                 FillWorkflow()
             Else
                 Dim frm As New frmNewWorkFlow(frmNewWorkFlow.OpenMode.EditEntry, WFID)
-                If frm.ShowDialog() = DialogResult.OK Then FillWorkflow()
+                If frm.ShowDialog(Me.FindForm()) = DialogResult.OK Then FillWorkflow()
                 frm.Dispose()
             End If
         Catch ex As Exception

@@ -833,7 +833,7 @@ Public Class frmNewWorkFlow
                 objWorkflow.ProfileTrigger = lkpProfile.EditValue
             End If
             Dim dlg As New frmNewWFStep(frmNewWFStep.OpenMode.NewEntry, ws, objWorkflow)
-            If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If dlg.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                 ' STEPID and ORDERNO are assigned only after OK. With 3 steps the new one gets
                 ' ORDERNO 4.
                 ws.STEPID = ws.GetMaxtStepID
@@ -870,7 +870,7 @@ Public Class frmNewWorkFlow
                     objWorkflow.ProfileTrigger = lkpProfile.EditValue
                 End If
                 Dim dlg As New frmNewWFStep(frmNewWFStep.OpenMode.EditEntry, ws, objWorkflow)
-                If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
+                If dlg.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                     ' "X" becomes "E" so a step changed in the dialog is updated on save. "N"
                     ' stays "N" so a step that was never saved is still inserted.
                     If ws.TRANSTYPE = "X" Then ws.TRANSTYPE = "E"
@@ -909,7 +909,7 @@ Public Class frmNewWorkFlow
                 ' frmWFDel confirmation; other steps get a plain Yes/No question.
                 If (Convert.ToInt32(objDB.cmdExecuteScalar("SELECT COUNT(*) FROM WFINSTANCEMASTER WHERE CURRENTSTEP='" & Replace(ws.STEPID, "'", "''") & "' AND COMPLETED=0 AND CANCELLED=0", False))) > 0 Then
                     Dim dlg As New frmWFDel(frmWFDel.DeleteType.Steps)
-                    If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
+                    If dlg.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                         blnFlg = True
                     End If
                     dlg.Dispose()
