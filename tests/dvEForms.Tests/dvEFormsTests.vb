@@ -83,6 +83,15 @@ Public Class dvEFormsTests
         Assert.Equal("TEXTBOX", back.dtChild.Rows(0)("TYPE").ToString)
     End Sub
 
+    ' Step 1's Next takes the user to the form's fields page.
+    <Fact>
+    Public Sub FirstStepsNextOpensTheFieldsPage()
+        Dim ctl As Designer = Open(Designer.FormOpenMode.NewForm)
+        CType(ctl.Controls.Find("btnNextGeneral", True)(0), Button).PerformClick()
+        Assert.Equal("tpFormTemplate", CType(ctl.Controls.Find("tcEForms", True)(0), DevExpress.XtraTab.XtraTabControl).SelectedTabPage.Name)
+        ctl.FindForm().Close()
+    End Sub
+
     <Fact>
     Public Sub RefusesAFieldNameTheFormAlreadyHas()
         Dim taken As New DataTable
