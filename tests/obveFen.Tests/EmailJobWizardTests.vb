@@ -85,6 +85,16 @@ Public Class EmailJobWizardTests
         Assert.Equal(0, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM EMAILJOBCONFIGURATION WHERE JOBNAME=@p0", "No recipient")))
     End Sub
 
+    ' The wizard's Next stands inside its page, where the user can click it.
+    <Fact>
+    Public Sub NextStandsInsideTheWizard()
+        Dim w As Global.obveFen.obveFen = Host(New List(Of String))
+        Dim b As SimpleButton = C(Of SimpleButton)(w, "btnNext")
+        Dim inside As Boolean = b.Parent.ClientRectangle.Contains(b.Bounds)
+        w.ParentForm.Dispose()
+        Assert.True(inside)
+    End Sub
+
     <Fact>
     Public Sub ProfileWithoutDateIndexGivesNoRuleAndNextNeedsAFolder()
         Dim msgs As New List(Of String)
