@@ -34,7 +34,7 @@ Imports GalbeRio
 Partial Public Class dvEForms
     Inherits System.Windows.Forms.UserControl
 
-    Private Sub btnFinalSave_Click(sender As Object, e As EventArgs) Handles btnFinalSave.Click
+    Private Sub btnFinalSave_Click(sender As Object, e As EventArgs) Handles btnFinalSave.Click, btnSave.Click
         Try
 
             Dim strVersionNo As String = ""
@@ -63,7 +63,7 @@ Partial Public Class dvEForms
             ' below.
             Dim fVerion As New frmVersion(IIf((Mode = FormOpenMode.NewMode), 0, 1), previousVersionNo, "")
             ' Cancelling the version dialog ends the save before anything is written.
-            If fVerion.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If fVerion.ShowDialog(Me.FindForm()) = Windows.Forms.DialogResult.OK Then
                 blnFlag = fVerion.blnCreateVersion
                 If blnFlag = True Then
                     strVersionNote = fVerion.versionNote

@@ -138,6 +138,11 @@ Partial Public Class frmServer
         FillReport(lblOwnerwiseReport.Text, "SELECT C.FILENAME, DBO.NAMEPATH(C.FILEID, 'N') AS LOCATION, U.USERNAME FROM CONTAINER C JOIN USERMASTER U ON U.USERID = C.OWNERID WHERE" & FileCond & If(owners = "", "", " AND C.OWNERID" & owners) & " ORDER BY U.USERNAME, C.FILENAME", "", names, values)
     End Sub
 
+    ''' <summary>The versions row's label takes the user to its count box.</summary>
+    Private Sub lblVersions_Click(sender As Object, e As EventArgs) Handles lblVersions.Click
+        spnVersion.Focus()
+    End Sub
+
     Private Sub btnVersionReport_Click(sender As Object, e As EventArgs) Handles btnVersionReport.Click
         FillReport(lblVersions.Text & " " & CInt(spnVersion.Value), "SELECT C.FILENAME, DBO.NAMEPATH(C.FILEID, 'N') AS LOCATION, C.VERSIONS FROM CONTAINER C WHERE" & FileCond & " AND C.VERSIONS > @VERSIONS ORDER BY C.VERSIONS DESC, C.FILENAME", "", New ArrayList From {"VERSIONS"}, New ArrayList From {CInt(spnVersion.Value)})
     End Sub
@@ -174,6 +179,11 @@ Partial Public Class frmServer
         Dim range As String = Format(f, "d") & " - " & Format(t, "d")
         Dim group As String = If(byCabinet, "(SELECT FOLDERNAME FROM FOLDERSTRUCTURE WHERE FOLDERID = LEFT(DBO.ABSOLUTENAMEPATH(C.FILEID, 'N'), 10)) AS FOLDERNAME", "U.USERNAME")
         FillReport(If(byCabinet, My.Resources.NewFilesAddedbyCabinet, My.Resources.NewFilesaddedbyUser), "SELECT " & group & ", C.FILENAME, C.FILECREATEDDATE FROM CONTAINER C LEFT JOIN USERMASTER U ON U.USERID = C.OWNERID WHERE" & FileCond & " AND C.FILECREATEDDATE >= @FROMDATE AND C.FILECREATEDDATE < @TODATE ORDER BY 1, C.FILENAME", range, New ArrayList From {"FROMDATE", "TODATE"}, New ArrayList From {f, t.AddDays(1)})
+    End Sub
+
+    ''' <summary>Export to: the export menu (CSV, XLS, XLSX, PDF, XML, report) under the button.</summary>
+    Private Sub btnExportTo_Click(sender As Object, e As EventArgs) Handles btnExportTo.Click
+        popupExporTo.ShowPopup(btnExportTo.PointToScreen(New Point(0, btnExportTo.Height)))
     End Sub
 
     ''' <summary>The report menu's items: the shown report's print preview, or its rows written to a file.</summary>

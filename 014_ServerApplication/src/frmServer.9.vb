@@ -96,6 +96,7 @@ Partial Public Class frmServer
                 Case My.Resources.frmServer_trvLeft_Node23
                     selectTab("FS")
                     FillDocTypes()
+                    ShowFullTextStatus()
                 Case My.Resources.frmServer_trvLeft_Node21
                     selectTab("RT")
                 Case My.Resources.frmServer_trvLeft_Node32
@@ -172,6 +173,12 @@ Partial Public Class frmServer
             ' Show_Error is True.
             If Show_Error = True Then MessageBox.Show(sqlex.ToString())
         End Try
+    End Sub
+
+    ''' <summary>A click on the node already focused opens its tab again (the user may have left it by the tab headers).</summary>
+    Private Sub trvleft_MouseClick(sender As Object, e As MouseEventArgs) Handles trvleft.MouseClick
+        Dim hit As DevExpress.XtraTreeList.TreeListHitInfo = trvleft.CalcHitInfo(e.Location)
+        If hit.Node IsNot Nothing AndAlso hit.Node Is trvleft.FocusedNode Then trvleft_FocusedNodeChanged(trvleft, New FocusedNodeChangedEventArgs(Nothing, hit.Node))
     End Sub
 
     ''' <summary>
