@@ -57,6 +57,9 @@ key.SetValue("InstallDBbyUs", "True");
 key.SetValue("FileStreamExist", "True");
 // The language the installer was run in (the alert service, 002, starts its timers only when it is set).
 key.SetValue("LNCULTURE", "en-US");
+// The proxy settings setup leaves empty (no proxy chosen yet: the Proxy tab falls back to its second option).
+foreach (var v in new[] { "PxSetting", "PxIP", "PxPort", "PxUser", "PxPwd" })
+    if (key.GetValue(v) == null) key.SetValue(v, "");
 key.Close();
 // The e-mail capture service (047) reads the same values under its own key.
 key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"Software\Melranex\TORRIVEL\Server");
