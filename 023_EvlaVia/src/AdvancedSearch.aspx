@@ -8,6 +8,8 @@
 <head runat="server"><title>Advanced search</title><link rel="stylesheet" href="css/site.css" />
 <script type="text/javascript">
   function HideProcessWindow() { }
+  // the search is done: the explorer around the popup lists its result (as ProfileSearch does)
+  window.UpdateMain = function () { if (parent.UpdateMain) parent.UpdateMain(); };
   function SetHf(key, value) { var hf = document.getElementById('hf'), o = JSON.parse(hf.value || '{}'); o[key] = value; hf.value = JSON.stringify(o); }
   function ProfileEditor_SelectedIndexChanged(s, e) { SetHf('PROFILENAME', s.value); SetHf('PROPERTYNAME', '-99'); __doPostBack('gvprofile', 'STARTEDIT'); }
   function PropertyEditor_SelectedIndexChanged(s, e) { SetHf('PROPERTYNAME', s.value); __doPostBack('gvprofile', 'STARTEDIT'); }

@@ -26,7 +26,7 @@ function AttachChosenFiles(input) {
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" EnablePageMethods="true" />
   <asp:HiddenField ID="TxtFilesAttached" runat="server" />
-  <dx:ASPxUploadControl ID="ASPxUploadControl1" runat="server" OnFileUploadComplete="UploadControl_FileUploadComplete" onchange="AttachChosenFiles(this);" />
+  <dx:ASPxUploadControl ID="ASPxUploadControl1" runat="server" OnFileUploadComplete="UploadControl_FileUploadComplete" multiple="multiple" onchange="AttachChosenFiles(this);" />
   <dx:ASPxLabel ID="lblMaxFileSize" runat="server" Text="Largest file: {0} MB" />
   <asp:UpdatePanel ID="UPProperties" runat="server" UpdateMode="Conditional"><ContentTemplate>
   <table><tr id="trFilingMode" runat="server"><td><dx:ASPxLabel ID="ASPxLabel4" runat="server" Text="Filing" /></td><td><dx:ASPxRadioButtonList ID="RdgFilingMode" runat="server" onclick="__doPostBack('', this.querySelector('input:checked').value == '1' ? 'AUTOPROFILE' : 'MANUALPROFILE');"><Items><dx:ListEditItem Text="Manual" Value="0" /><dx:ListEditItem Text="Automatic (by profile)" Value="1" /></Items></dx:ASPxRadioButtonList></td></tr></table>

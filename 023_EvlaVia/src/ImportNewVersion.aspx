@@ -1,7 +1,8 @@
 <%@ Page Language="C#" AutoEventWireup="true" Inherits="EvlaVia.ImportNewVersion" EnableEventValidation="false" %>
 <%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
 <%-- ImportNewVersion (FID, FName): the checked-out document's new content, uploaded with a version note; the upload
-     control's FileUploadComplete stores it as the new version. Its controls in their plainest working markup. --%>
+     control's FileUploadComplete stores it as the new version, and once the page is back the explorer lists it (the
+     popup closes) or the refusal is shown. Its controls in their plainest working markup. --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>ImportNewVersion</title><link rel="stylesheet" href="css/site.css" /></head>
@@ -10,7 +11,7 @@
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
   <dx:ASPxRoundPanel ID="ASPxRoundPanel1" runat="server" HeaderText="Import new version" />
   <dx:ASPxLabel ID="ASPxLabel1" runat="server" Text="File" />
-  <dx:ASPxUploadControl ID="UCheckInFile" runat="server" OnFileUploadComplete="UCheckInFile_FileUploadComplete" />
+  <dx:ASPxUploadControl ID="UCheckInFile" runat="server" OnFileUploadComplete="UCheckInFile_FileUploadComplete" ClientSideEvents-FileUploadComplete="function(s,e){ if (!e.isValid) alert(e.callbackData); else if (parent.RefreshGrid) parent.RefreshGrid(); }" />
   <dx:ASPxLabel ID="ASPxLabel2" runat="server" Text="Version notes" />
   <dx:ASPxTextBox ID="TxtCheckInVersionNotes" runat="server" />
   <dx:ASPxButton ID="btnOK" runat="server" Text="OK" />

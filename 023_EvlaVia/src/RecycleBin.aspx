@@ -2,7 +2,8 @@
 <%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
 <%-- RecycleBin (Main's "Recycle bin"): the controls its code-behind declares, in their plainest working markup. Delete,
      restore and empty are the callback panel's parameters Delete, Restore and EmptyBin (the toolbar's items send them; the
-     toolbar stands outside the update panel, whose refresh would drop its client handler); a row clicked is selected. --%>
+     toolbar stands outside the update panel, whose refresh would drop its client handler); a row clicked is selected and
+     enables Delete and Restore (the code-behind disables them after each bind). --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>Recycle bin</title><link rel="stylesheet" href="css/site.css" /></head>
@@ -14,7 +15,7 @@
         <dx:MenuItem Name="Delete" Text="Delete" /><dx:MenuItem Name="Restore" Text="Restore" /><dx:MenuItem Name="EmptyBin" Text="Empty recycle bin" />
       </Items></dx:ASPxMenu>
     <asp:UpdatePanel ID="UPRecycleBin" runat="server" UpdateMode="Conditional"><ContentTemplate>
-      <dx:ASPxGridView ID="GrdMain" runat="server" KeyFieldName="FILE_FOLDERID" OnDataBinding="GrdMain_DataBinding" OnHtmlDataCellPrepared="GrdMain_HtmlDataCellPrepared">
+      <dx:ASPxGridView ID="GrdMain" runat="server" KeyFieldName="FILE_FOLDERID" OnDataBinding="GrdMain_DataBinding" OnHtmlDataCellPrepared="GrdMain_HtmlDataCellPrepared" ClientSideEvents-FocusedRowChanged="function(s,e){ ['Delete', 'Restore'].forEach(function (n) { ToolBarRecycleBin.GetItemByName(n).SetEnabled(true); }); }">
         <Columns>
           <dx:GridViewDataTextColumn FieldName="ICON" Caption=" " />
           <dx:GridViewDataTextColumn FieldName="FILEFOLDERNAME" Caption="Name" />

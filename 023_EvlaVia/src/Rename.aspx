@@ -7,10 +7,10 @@
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
-  <dx:ASPxLabel ID="lblRename" runat="server" />
+  <dx:ASPxLabel ID="lblRename" runat="server" Text="Rename" />
   <dx:ASPxTextBox ID="txtRename" runat="server" />
-  <dx:ASPxButton ID="btnOK" runat="server" OnClick="btnOK_Click" />
-  <dx:ASPxButton ID="btnCancel" runat="server" />
+  <dx:ASPxButton ID="btnOK" runat="server" Text="OK" OnClick="btnOK_Click" />
+  <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" />
 </form>
 </body>
 </html>

@@ -9,13 +9,13 @@
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
   <dx:ASPxImage ID="ASPxImage1" runat="server" />
   <dx:ASPxTextBox ID="txtFreeSearch" runat="server" />
-  <dx:ASPxCheckBox ID="chkNameDesc" runat="server" />
-  <dx:ASPxCheckBox ID="chkSrchindval_free" runat="server" />
-  <dx:ASPxCheckBox ID="chkSrchContn_Free" runat="server" />
-  <dx:ASPxButton ID="btnFreeSearch" runat="server" OnClick="btnFreeSearch_Click" />
+  <dx:ASPxCheckBox ID="chkNameDesc" runat="server" Text="Name and description" />
+  <dx:ASPxCheckBox ID="chkSrchindval_free" runat="server" Text="Index values" />
+  <dx:ASPxCheckBox ID="chkSrchContn_Free" runat="server" Text="Content" />
+  <dx:ASPxButton ID="btnFreeSearch" runat="server" Text="Search" OnClick="btnFreeSearch_Click" />
   <asp:HiddenField ID="hdnfld" runat="server" />
-  <dx:ASPxButton ID="btnRefineSave" runat="server" Visible="false" OnClick="btnRefineSave_Click" />
-  <dx:ASPxHyperLink ID="hypAdvSearchFree" runat="server" NavigateUrl="AdvancedSearch.aspx" />
+  <dx:ASPxButton ID="btnRefineSave" runat="server" Text="Save" Visible="false" OnClick="btnRefineSave_Click" />
+  <dx:ASPxHyperLink ID="hypAdvSearchFree" runat="server" Text="Advanced search" NavigateUrl="AdvancedSearch.aspx" />
 </form>
 </body>
 </html>

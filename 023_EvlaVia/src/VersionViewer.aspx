@@ -1,7 +1,8 @@
 <%@ Page Language="C#" AutoEventWireup="true" Inherits="EvlaVia.VersionViewer" EnableEventValidation="false" %>
 <%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
 <%-- VersionViewer (FID): the kept versions of a document; its controls in their plainest working markup, with the
-     events it handles (postback arguments RefreshVersions, DeleteVersion#<version id>##<name>). --%>
+     events it handles (postback arguments RefreshVersions, DeleteVersion#<version id>##<name>); each row's status image is the
+     template control "img" its HtmlRowCreated sets. --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>Versions</title><link rel="stylesheet" href="css/site.css" /><script type="text/javascript">function HideProcessWindow() { }</script></head>
@@ -18,6 +19,7 @@
         OnHtmlDataCellPrepared="GrdMain_HtmlDataCellPrepared" OnHtmlRowCreated="GrdMain_HtmlRowCreated">
       <Columns>
         <dx:GridViewDataColumn FieldName="ICON" Caption=" " />
+        <dx:GridViewDataColumn FieldName="FLAGIMAGEID" Caption="Status"><DataItemTemplate><asp:Image ID="img" runat="server" /></DataItemTemplate></dx:GridViewDataColumn>
         <dx:GridViewDataTextColumn FieldName="SAVEASEXTNAME" Caption="Name" />
         <dx:GridViewDataTextColumn FieldName="VERSION" Caption="Version" />
         <dx:GridViewDataTextColumn FieldName="DISPLAYSIZE" Caption="Size" />

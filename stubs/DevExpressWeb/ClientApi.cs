@@ -118,6 +118,8 @@ namespace DevExpress.Web
     rows: function () { var e = this.GetMainElement(); return e ? Array.prototype.slice.call(e.querySelectorAll('tr[data-key]')) : []; },
     GetFocusedRowIndex: function () { var r = this.rows(); for (var i = 0; i < r.length; i++) if (/\bdxgvFocusedRow\b/.test(r[i].className)) return i; return -1; },
     SetFocusedRowIndex: function (n) { this.rows().forEach(function (r, i) { r.className = r.className.replace(/\s*dxgvFocusedRow/g, '') + (i == n ? ' dxgvFocusedRow' : ''); }); },
+    // a menu's item (its li): SetEnabled greys it and keeps it from being clicked, as the server's ClientEnabled = false does
+    GetItemByName: function (n) { var e = this.GetMainElement(), li = e && e.querySelector('[data-item-name=""' + n + '""]'); return li && { name: n, SetEnabled: function (v) { if (v) { li.removeAttribute('aria-disabled'); li.style.color = ''; } else { li.setAttribute('aria-disabled', 'true'); li.style.color = '#999'; } }, GetEnabled: function () { return !li.getAttribute('aria-disabled'); } }; },
     GetRowKey: function (n) { var r = this.rows()[n]; return r ? r.getAttribute('data-key') : null; },
     GetVisibleRowsOnPage: function () { return this.rows().length; },
     raise: function (name, e) { var h = this.c.events[name]; if (!h) return; e = e || {}; (0, eval)('(' + h + ')')(this, e); return e; }
@@ -139,6 +141,7 @@ namespace DevExpress.Web
       if (ev.ItemClick) e.addEventListener('click', function (x) { var a = x.target.closest('[data-item-name]'); if (a) { x.preventDefault(); if (a.getAttribute('aria-disabled')) return; var p = a.parentElement.closest('[data-item-name]'); o.raise('ItemClick', { item: { name: a.getAttribute('data-item-name'), GetText: function () { return a.textContent; }, parent: p && { name: p.getAttribute('data-item-name') } }, processOnServer: false }); } });
     });
     dx.all.forEach(function (o) { o.raise('Init'); });
+    dx.all.forEach(function (o) { (o.uploaded || []).forEach(function (u) { o.raise('FileUploadComplete', u); }); });
     dx.all.forEach(function (o) { if (o.c.ended) { o.raise('EndCallback'); o.raise('CallbackComplete', { result: window[o.name + '_result'], parameter: '' }); } });
   });
   return dx;

@@ -624,7 +624,10 @@ namespace DevExpress.Web
         }
         public void RaisePostDataChangedEvent()
         {
-            foreach (var f in UploadedFiles) FileUploadComplete?.Invoke(this, new FileUploadCompleteEventArgs(f));
+            // each file's result goes to the client's FileUploadComplete (e.isValid, e.callbackData, e.errorText) once the page is back
+            var done = new List<object>();
+            foreach (var f in UploadedFiles) { var a = new FileUploadCompleteEventArgs(f); FileUploadComplete?.Invoke(this, a); done.Add(new Dictionary<string, object> { { "isValid", a.IsValid }, { "callbackData", a.CallbackData ?? "" }, { "errorText", a.ErrorText ?? "" } }); }
+            JSProperties["uploaded"] = done;
         }
         protected override void AddAttributesToRender(HtmlTextWriter writer)
         {

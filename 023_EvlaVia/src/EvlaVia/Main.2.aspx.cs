@@ -1039,7 +1039,7 @@ namespace EvlaVia
                     }
                     else
                     {
-                        ScriptManager.RegisterClientScriptBlock(UPMainTabs, GetType(), "", "RefreshTreeFromProperty()", true);
+                        ScriptManager.RegisterClientScriptBlock(UPMainTabs, GetType(), "", "RefreshTreeFromProperty();", true);
                     }
                     if (hdnAppMode.Value.ToString() == "Search")
                     {

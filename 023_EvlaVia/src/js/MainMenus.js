@@ -49,6 +49,8 @@ function OnMainMenuItemClick(s, e) {
     case 'Ownership': if (mnuNeed(it.id)) mnuOpen('Ownership.aspx?FFID=' + q(it.id) + '&OWNERSHIPID=', 'Ownership'); break;
     case 'ChangeOwner': if (mnuNeed(it.id)) mnuOpen('ChangeOwner.aspx?FFID=' + q(it.id) + '&OWNERID=' + q(mnuOwner(it.id)), 'Change owner'); break;
     case 'NewVersion': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('ImportNewVersion.aspx?FID=' + q(mnuRowID()) + '&FName=' + q(mnuCell('NAME')), 'New version'); break;
+    // check out / undo check-out: Main's page methods, then the grid again (its lock icon)
+    case 'CheckOut': case 'UndoCheckOut': if (mnuNeed(mnuRowID(), 'a file')) mnuPage(n == 'CheckOut' ? 'CheckOutFile' : 'UndoCheckOutFile', { FileID: mnuRowID(), FileName: mnuCell('NAME') }).then(function (r) { if (r != 'SUCCESS') alert(r); RefreshGrid(); }); break;
     case 'Versions': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('VersionViewer.aspx?FID=' + q(mnuRowID()), 'Versions'); break;
     case 'QuickEmail': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('QuickEmail.aspx?FFID=' + q(mnuRowID()) + '&FILENAME=' + q(mnuCell('NAME')) + '&Path=', 'E-mail'); break;
     case 'Notes': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('DocumentNotes.aspx?FFID=' + q(mnuRowID()), 'Notes'); break;
@@ -69,6 +71,11 @@ function OnMainMenuItemClick(s, e) {
 }
 // Main's search buttons: the advanced and the profile search
 function OnAdvanceSearchClick(s, e) { e.processOnServer = false; mnuOpen('AdvancedSearch.aspx', 'Advanced search'); }
+// the search box (btnSearchMain_new1, or _new2 once a search shows it): its button or Enter posts "LoadSearch<box>",
+// which runs btnSearchMain_Click for that box
+function mnuSearchBox() { var b = document.getElementById('btnSearchMain_new2'); return b && b.style.display != 'none' && b.value ? 'btnSearchMain_new2' : 'btnSearchMain_new1'; }
+function mnuSearch(box) { box = box || mnuSearchBox(); var o = document.getElementById(box); if (o && o.value.trim()) __doPostBack('', 'LoadSearch' + box); }
+document.addEventListener('keydown', function (x) { if (x.key == 'Enter' && /^btnSearchMain_new[12]$/.test(x.target.id)) { x.preventDefault(); mnuSearch(x.target.id); } });
 function OnProfileSearchClick(s, e) { e.processOnServer = false; mnuOpen('ProfileSearch.aspx', 'Profile search'); }
 
 // the context menus: shown where the grid's row or the tree's folder is right-clicked
@@ -79,6 +86,12 @@ document.addEventListener('contextmenu', function (x) {
   if (!m) return;
   x.preventDefault();
   if (row) { GrdMain.SetFocusedRowIndex(GrdMain.rows().indexOf(row)); }
+  // a tree node right-clicked becomes the focused one (its path, key first, as the tree posts it)
+  if (node && !node.classList.contains('dxtlFocusedNode')) {
+    var path = [], li; for (li = node; li; li = li.parentElement.closest('#TreeMain li[data-key]')) path.push(li.getAttribute('data-key'));
+    document.getElementById('TreeMain_FK').value = path.join('|');
+    document.querySelectorAll('#TreeMain li.dxtlFocusedNode').forEach(function (f) { f.classList.remove('dxtlFocusedNode'); }); node.classList.add('dxtlFocusedNode');
+  }
   if (row && sessionStorage.getItem('wfMenuFor') != mnuRowID()) { mnuWorkflowMenu(mnuRowID(), GrdMain.rows().indexOf(row), x.clientX, x.clientY); return; }
   m.style.cssText = 'display:block;position:fixed;background:#fff;border:1px solid #888;z-index:900;left:' + x.clientX + 'px;top:' + x.clientY + 'px';
 });
@@ -99,8 +112,9 @@ function RefreshOnProfileChange() { RefreshGrid(); }
 function closeOwnerShipForm() { RefreshGrid(); }
 function closeChangeOwner() { RefreshGrid(); }
 function RefreshTasks() { HideGeneralWindow(); }
-function UpdateMain() { RefreshGrid(); }
-function UpdatemainSearch(what) { HideGeneralWindow(); __doPostBack('', what); }
+// a search's result (the session's DTSEARCH) is listed by Main's "LoadSearch"; the free search names it FREESEARCH
+function UpdateMain() { HideGeneralWindow(); __doPostBack('', 'LoadSearch'); }
+function UpdatemainSearch(what) { HideGeneralWindow(); __doPostBack('', what == 'FREESEARCH' ? 'LoadSearch' : what); }
 // a status that keeps a version (Main's FLGDV post-back) asks for the version's note: VersionNote reads the status and file
 // from the session
 function OpenVersionNotes() { if (document.readyState == 'loading') document.addEventListener('DOMContentLoaded', OpenVersionNotes); else mnuOpen('VersionNote.aspx', 'Version notes'); }
