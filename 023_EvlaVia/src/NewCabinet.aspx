@@ -44,7 +44,18 @@ document.addEventListener('change', function (x) {
   <dx:ASPxCheckBox ID="chkProfileTemplate" runat="server" Text="Profile Template" />
   <asp:UpdatePanel ID="Update_cmbProfile" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxComboBox ID="cmbProfile" runat="server" />
-  <dx:ASPxGridView ID="gvProfile" runat="server" OnHtmlRowCreated="gvProfile_HtmlRowCreated" />
+  <%-- the Profiles tab ("Profile" post-back) lists the profiles; those ticked are offered in the cabinet, the one chosen
+       its default (cabinet_commit reads the template controls CHKADD and rbDefault); the grid binds again on each
+       post-back from the list the tab kept (dtProf) --%>
+  <dx:ASPxButton ID="btnProfilesTab" runat="server" Text="Profile" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ __doPostBack('', 'Profile'); }" />
+  <dx:ASPxGridView ID="gvProfile" runat="server" KeyFieldName="PROFILEID" AutoGenerateColumns="false" DataSource='<%# ViewState["dtProf"] %>' OnHtmlRowCreated="gvProfile_HtmlRowCreated">
+    <Columns>
+      <dx:GridViewDataColumn FieldName="ADD" Caption="Add"><DataItemTemplate><dx:ASPxCheckBox ID="CHKADD" runat="server" Checked='<%# Convert.ToBoolean(Eval("ADD")) %>' /></DataItemTemplate></dx:GridViewDataColumn>
+      <dx:GridViewDataTextColumn FieldName="PROFILENAME" Caption="Profile" />
+      <dx:GridViewDataTextColumn FieldName="PROFILEDESC" Caption="Description" />
+      <dx:GridViewDataColumn FieldName="DEFAULTPROFILE" Caption="Default"><DataItemTemplate><dx:ASPxRadioButton ID="rbDefault" runat="server" Checked='<%# Convert.ToBoolean(Eval("DEFAULTPROFILE")) %>' /></DataItemTemplate></dx:GridViewDataColumn>
+    </Columns>
+  </dx:ASPxGridView>
   <dx:ASPxCheckBox ID="chkSecurityTemplate" runat="server" Text="Security Template" />
   <asp:UpdatePanel ID="updCmbProfile" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxComboBox ID="cmbSecurity" runat="server" />

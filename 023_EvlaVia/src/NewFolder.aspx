@@ -34,7 +34,7 @@
         <Columns>
           <asp:BoundField DataField="PROPERTYNAME" />
           <asp:TemplateField><ItemTemplate>
-            <dx:ASPxComboBox ID="TxtPropValue" runat="server" Visible="false" />
+            <dx:ASPxComboBox ID="TxtPropValue" runat="server" Visible="false" DropDownStyle="DropDown" />
             <dx:ASPxDateEdit ID="DtPropValue" runat="server" Visible="false" />
             <dx:ASPxComboBox ID="CmbPropValue" runat="server" Visible="false" />
             <dx:ASPxTextBox ID="txtMask_PropVal" runat="server" Visible="false" />
