@@ -110,6 +110,12 @@ Partial Public Class Search
             lstFolder.Add(LikeOn("F.NOTES", strQ))
         End If
         If SVERSION = "Y" Then lstFile.Add(LikeOn("F.VERSIONNOTE", strQ))
+        ' the quick search's index row (any profile, any index) is one more place the text is looked for
+        Dim blnQuickIndex As Boolean = SPROFILE = "1" AndAlso CalledFrom = eCalledFrom.FromQuickSearch AndAlso PROFILEDETAILS IsNot Nothing AndAlso PROFILEDETAILS.Count > 0
+        If blnQuickIndex Then
+            lstFile.Add(ProfileCondition("FILEPROPERTIES", "FILEID"))
+            lstFolder.Add(ProfileCondition("FOLDERPROPERTIES", "FOLDERID"))
+        End If
         ' With no text field chosen, the other criteria alone pick the rows.
         strSearchFileText = If(lstFile.Count > 0, "(" & String.Join(" OR ", lstFile) & ")", If(strQ.Trim("%"c) = "", "", "(1=1)"))
         strSearchFolderQuery = If(lstFolder.Count > 0, "(" & String.Join(" OR ", lstFolder) & ")", If(strQ.Trim("%"c) = "", "", "(1=1)"))
@@ -157,7 +163,7 @@ Partial Public Class Search
             lstFilter.Add("F.FOLDERID=" & Lit(SPATH))
             lstFldFilter.Add("F.FOLDERHEADER=" & Lit(SPATH))
         End If
-        If SPROFILE = "1" AndAlso PROFILEDETAILS IsNot Nothing AndAlso PROFILEDETAILS.Count > 0 Then
+        If SPROFILE = "1" AndAlso Not blnQuickIndex AndAlso PROFILEDETAILS IsNot Nothing AndAlso PROFILEDETAILS.Count > 0 Then
             lstFilter.Add(ProfileCondition("FILEPROPERTIES", "FILEID"))
             lstFldFilter.Add(ProfileCondition("FOLDERPROPERTIES", "FOLDERID"))
         End If
@@ -185,6 +191,10 @@ Partial Public Class Search
         For Each sp As SearchProfile In PROFILEDETAILS
             ' any profile (the web pages store 000000, the explorer -99) and any index add no test
             Dim strOne As String = If(sp.Profileid = "" OrElse sp.Profileid = "-99" OrElse sp.Profileid = "000000", "1=1", "F.PROFID=" & Lit(sp.Profileid))
+            ' any index with a value given: the value in any of the item's indexes ('*' as a wildcard)
+            If sp.Propertyid = "-99" AndAlso (sp.PropertyValue & "").Trim("*"c) <> "" Then
+                strOne &= " AND EXISTS (SELECT 1 FROM " & table & " P WHERE P." & key & "=F." & key & " AND UPPER(P.PROPERTYVALUE) LIKE " & Lit(UCase(sp.PropertyValue).Replace("*", "%")) & ")"
+            End If
             If sp.Propertyid <> "" AndAlso sp.Propertyid <> "-99" Then
                 Dim strTest As String
                 ' the web pages store the criterion as its shown text (Is equal to, Is less than, ...)

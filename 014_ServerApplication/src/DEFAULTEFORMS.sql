@@ -113,3 +113,11 @@ GO
 -- user editors sets USERMASTER.ALLOWWEBACCESS, so without it no one could sign in to a new repository's web client.
 UPDATE USERMASTER SET ALLOWWEBACCESS = 1 WHERE USERID = 'UR0001'
 GO
+-- 015 (its database update gives each user a 'SearchOptions' row keyed by the user's ID, with these values): the
+-- administrator's search options, which the web client's search box (Main's btnSearchMain_Click) and Options read.
+INSERT INTO SAVESEARCH (SSNO, SSNAME, CONDFLG, SFNAME, SDESC, SCONT, SVERSION, SPATH, FILECREATED, CHECKEDBY, FROM_DT,
+    THROUGH_DT, FILEMODE, DAYS, SIZEMODE, FSIZE, OWNERID, SPROFILE, STEXT, VERSION, SEARCHTEXT, SNOTE, FLAGNAME,
+    SFOLDERFILE, SOWNER, SECURITY, TYPEOFSEARCH, SHOWCRITERIA)
+VALUES ('UR0001', 'SearchOptions', '0', 'Y', 'Y', 'N', 'N', 'FOCUSEDFOLDER', 'N', 'N', NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, '0', NULL, NULL, NULL, 'Y', NULL, 1, 'UR0001', '0', '1', 'N')
+GO

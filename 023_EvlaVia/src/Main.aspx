@@ -56,7 +56,7 @@
   <dx:ASPxButtonEdit ID="btnSearchMain_new1" runat="server" />
   <dx:ASPxButtonEdit ID="btnSearchMain_new2" runat="server" />
   <input type="button" id="btnSearchGo" value="Search" onclick="mnuSearch()" />
-  <dx:ASPxButton ID="btnSearchOptions" runat="server" />
+  <dx:ASPxButton ID="btnSearchOptions" runat="server" Text="Search options" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ mnuOpen('Options.aspx', 'Search options'); }" />
   <table><tr><td id="searchsep" runat="server"></td></tr></table>
   <dx:ASPxButton ID="btnAdvanceSearch" runat="server" Text="Advanced search" AutoPostBack="false" ClientSideEvents-Click="OnAdvanceSearchClick" />
   <dx:ASPxButton ID="btnProfileSearch" runat="server" Text="Profile search" AutoPostBack="false" ClientSideEvents-Click="OnProfileSearchClick" />

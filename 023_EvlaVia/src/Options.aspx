@@ -41,7 +41,7 @@ function OnCloseClick() { if (window.opener) window.close(); }
   <dx:ASPxButton ID="btnUp" runat="server" Text="Up" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('', 'MoveUp');}" />
   <dx:ASPxButton ID="btnDown" runat="server" Text="Down" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('', 'MoveDown');}" />
   <dx:ASPxButton ID="btnSave" runat="server" Text="Save" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('', 'SaveOpt');}" />
-  <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(){window.close();}" />
+  <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(){ if (parent != window && parent.HideGeneralWindow) parent.HideGeneralWindow(); else window.close(); }" />
 </form>
 </body>
 </html>

@@ -118,6 +118,8 @@ function UpdatemainSearch(what) { HideGeneralWindow(); __doPostBack('', what == 
 // a status that keeps a version (Main's FLGDV post-back) asks for the version's note: VersionNote reads the status and file
 // from the session
 function OpenVersionNotes() { if (document.readyState == 'loading') document.addEventListener('DOMContentLoaded', OpenVersionNotes); else mnuOpen('VersionNote.aspx', 'Version notes'); }
+// the search options saved (Options.aspx): the popup closes, the search box reads them on its next search
+function updateSearchOptions() { HideGeneralWindow(); }
 function ShowSaveSearch() { mnuOpen('SaveSearch.aspx', 'Save search'); }
 
 // The grid row's "Workflow" submenu (Main's GenerateWorkMenu): built by the server for the right-clicked document
