@@ -47,11 +47,11 @@
   <asp:UpdatePanel ID="UPSearchTree" runat="server" UpdateMode="Conditional" OnUnload="UPSearchTree_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dxtl:ASPxTreeList ID="SearchTree" runat="server" KeyFieldName="ID" ParentFieldName="PARENTID" />
   <asp:UpdatePanel ID="UPBtnSearch" runat="server" UpdateMode="Conditional" OnUnload="UPBtnSearch_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-  <dx:ASPxButton ID="btnSaveSearchMain" runat="server" />
-  <dx:ASPxButton ID="btnRefineSearchMain" runat="server" />
+  <dx:ASPxButton ID="btnSaveSearchMain" runat="server" Text="Save search" />
+  <dx:ASPxButton ID="btnRefineSearchMain" runat="server" Text="Refine search" />
   <asp:UpdatePanel ID="UpTopFreeSearch" runat="server" UpdateMode="Conditional" OnUnload="UpTopFreeSearch_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <asp:Panel ID="explorerToolbar" runat="server"></asp:Panel>
-  <dx:ASPxButton ID="btnHome" runat="server" />
+  <dx:ASPxButton ID="btnHome" runat="server" Text="Home" />
   <dx:ASPxMenu ID="mnuSaveSearch" runat="server" />
   <dx:ASPxButtonEdit ID="btnSearchMain_new1" runat="server" />
   <dx:ASPxButtonEdit ID="btnSearchMain_new2" runat="server" />
@@ -67,10 +67,10 @@
   <dx:ASPxMenu ID="mnuExporter" runat="server" />
   <asp:Panel ID="sharelinkToolbar" runat="server"></asp:Panel>
   <dx:ASPxMenu ID="SharedLinkToolbar" runat="server"><Items><dx:MenuItem Name="TINEWSL" Text="New shared link" /><dx:MenuItem Name="TIEDITSL" Text="Edit" /><dx:MenuItem Name="TIDELETESL" Text="Delete" /><dx:MenuItem Name="TIEXPIRYSL" Text="Expiry" /><dx:MenuItem Name="TIRESENDSL" Text="Resend" /><dx:MenuItem Name="TIREPORTSL" Text="Report" /><dx:MenuItem Name="TINEWRL" Text="New request link" /><dx:MenuItem Name="TINEWSR" Text="New signature request" /><dx:MenuItem Name="TISUMMARYSR" Text="Summary" /><dx:MenuItem Name="TICANCELREQSR" Text="Cancel request" /><dx:MenuItem Name="TISIGNCERT" Text="Signing certificate" /></Items></dx:ASPxMenu>
-  <dx:ASPxButton ID="btnShowHideLink" runat="server" />
-  <dx:ASPxLabel ID="lblSR" runat="server" />
+  <dx:ASPxButton ID="btnShowHideLink" runat="server" Text="Show/hide" />
+  <dx:ASPxLabel ID="lblSR" runat="server" Text="Show" />
   <dx:ASPxComboBox ID="cmbSR" runat="server" SelectedIndex="0"><Items><dx:ListEditItem Text="Last 90 days" Value="90" /><dx:ListEditItem Text="Last 180 days" Value="180" /><dx:ListEditItem Text="All" Value="All" /></Items></dx:ASPxComboBox>
-  <dx:ASPxButton ID="btnShowHideSR" runat="server" />
+  <dx:ASPxButton ID="btnShowHideSR" runat="server" Text="Show/hide" />
   <asp:UpdatePanel ID="UPMainTabs" runat="server" UpdateMode="Conditional" OnUnload="UPMainTabs_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxGridViewExporter ID="gvExporter" runat="server" />
   <dx:ASPxGridView ID="GrdMain" runat="server" OnDataBound="GrdMain_DataBound" OnCustomCallback="GrdMain_CustomCallback" OnHtmlDataCellPrepared="GrdMain_HtmlDataCellPrepared" OnHtmlRowCreated="GrdMain_HtmlRowCreated" OnHtmlRowPrepared="GrdMain_HtmlRowPrepared" OnCustomColumnSort="GrdMain_CustomColumnSort" OnInit="GrdMain_Init" OnDataBinding="GrdMain_DataBinding" />
@@ -85,10 +85,10 @@
   <asp:UpdatePanel ID="UPMainPreview" runat="server" UpdateMode="Conditional" OnUnload="UPMainPreview_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxCallbackPanel ID="cbViewer" runat="server" OnCallback="cbpdf_Callback" />
   <dx:ASPxLabel ID="ASPxLabel1" runat="server" />
-  <dx:ASPxButton ID="btnFullScreen" runat="server" />
-  <dx:ASPxButton ID="btnPreviewPDF" runat="server" />
-  <dx:ASPxButton ID="btnDownload" runat="server" />
-  <dx:ASPxButton ID="btnCloseViewer" runat="server" />
+  <dx:ASPxButton ID="btnFullScreen" runat="server" Text="Full screen" />
+  <dx:ASPxButton ID="btnPreviewPDF" runat="server" Text="Preview as PDF" />
+  <dx:ASPxButton ID="btnDownload" runat="server" Text="Download" />
+  <dx:ASPxButton ID="btnCloseViewer" runat="server" Text="Close" />
   <div id="divnoprev" runat="server"></div>
   <asp:Localize ID="Localize2" runat="server" />
   <div id="divmaxpdflimit" runat="server"></div>
@@ -100,10 +100,10 @@
   <uc:dvEmailReader ID="dvemailreader1" runat="server" />
   <uc:PDFViewer ID="pdfviewer1" runat="server" />
   <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional" OnUnload="UpdatePanel1_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-  <dx:ASPxButton ID="btnProfile" runat="server" />
+  <dx:ASPxButton ID="btnProfile" runat="server" Text="Profile" />
   <dx:ASPxButton ID="btnNotes" runat="server" Text="Notes" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ ShowNotesPanel(); }" /></dx:ASPxButton>
   <dx:ASPxButton ID="btnTask" runat="server" Text="Tasks" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ var cell = document.querySelector('#GrdMain tr.dxgvFocusedRow td[data-field=PATH]'); window.open('Task_Show_RightPnl.aspx?FID=' + encodeURIComponent(cell ? cell.textContent.split('\\').pop() : ''), 'Tasks'); }" /></dx:ASPxButton>
-  <dx:ASPxButton ID="btnPreivew" runat="server" />
+  <dx:ASPxButton ID="btnPreivew" runat="server" Text="Preview" />
   <asp:UpdatePanel ID="UpFooter" runat="server" UpdateMode="Conditional" OnUnload="UpFooter_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxLabel ID="stbarLic" runat="server" />
   <dx:ASPxLabel ID="stbarUser" runat="server" />
@@ -164,8 +164,8 @@
   <dx:ASPxComboBox ID="AssignPComboBox" runat="server" />
   <dx:ASPxGridLookup ID="ASPxGridLookup1" runat="server" OnDataBinding="ASPxGridLookup1_DataBinding" />
   <dx:ASPxSpinEdit ID="versionSpinedit" runat="server" />
-  <dx:ASPxButton ID="lstOk" runat="server" />
-  <dx:ASPxButton ID="lstCancel" runat="server" />
+  <dx:ASPxButton ID="lstOk" runat="server" Text="OK" />
+  <dx:ASPxButton ID="lstCancel" runat="server" Text="Cancel" />
   <dx:ASPxPopupControl ID="GeneralWindowWFDesigner" runat="server" />
   <dx:PopupControlContentControl ID="PopupControlContentControl14" runat="server" />
   <dx:ASPxPopupControl ID="GeneralWindowEditDocument" runat="server" />
@@ -182,7 +182,7 @@
   <dx:ASPxLabel ID="lblCurrentTheme" runat="server" />
   <dx:ASPxListBox ID="lstTheme" runat="server" />
   <dx:ASPxLabel ID="ASPxLabel5" runat="server" />
-  <dx:ASPxButton ID="btnChange" runat="server" />
+  <dx:ASPxButton ID="btnChange" runat="server" Text="Change" />
   <dx:ASPxTextBox ID="txtCopyLink" runat="server" />
 </form>
 </body>

@@ -7,10 +7,10 @@
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
-  <dx:ASPxLabel ID="lblRename" runat="server" Text="Rename" />
+  <dx:ASPxLabel ID="lblRename" runat="server" Text="New name" />
   <dx:ASPxTextBox ID="txtRename" runat="server" />
   <dx:ASPxButton ID="btnOK" runat="server" Text="OK" OnClick="btnOK_Click" />
-  <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" />
+  <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ Win_Close(); }" />
 </form>
 </body>
 </html>
