@@ -44,7 +44,7 @@
     <dx:ASPxLabel ID="txtAccessed" runat="server" />
     <dx:ASPxRoundPanel ID="ASPxRoundPanel2" runat="server" HeaderText="Document ID"><dx:ASPxTextBox ID="txtToken" runat="server" /> <dx:ASPxButton ID="btnEdit" runat="server" Text="Edit" AutoPostBack="false" /> <dx:ASPxButton ID="btnDelete" runat="server" Text="Delete" AutoPostBack="false" /></dx:ASPxRoundPanel>
     <dx:ASPxRoundPanel ID="ASPxRoundPanel1" runat="server" />
-    <dx:ASPxLabel ID="lblIcon0" runat="server" Text="Icon0" />
+    <dx:ASPxLabel ID="lblIcon0" runat="server" Text="Folder icon" />
     <dx:ASPxLabel ID="ASPxLabel2" runat="server" />
     <dx:ASPxComboBox ID="cmbTemplate" runat="server" /><br />
     <dx:ASPxLabel ID="ASPxLabel3" runat="server" />
@@ -61,9 +61,9 @@
     <dx:ASPxComboBox ID="lkupSection" runat="server" /><br />
   </fieldset>
   <fieldset id="tabProfiles"><legend>Profiles</legend>
-    <dx:ASPxRadioButton ID="rdProfile0" runat="server" Text="Profile0" GroupName="rdProfile" onclick="__doPostBack('','ProfileSelectionChanged##0');" /><br />
-    <dx:ASPxRadioButton ID="rdProfile1" runat="server" Text="Profile1" GroupName="rdProfile" onclick="__doPostBack('','ProfileSelectionChanged##1');" /><br />
-    <dx:ASPxRadioButton ID="rdProfile2" runat="server" Text="Profile2" GroupName="rdProfile" onclick="__doPostBack('','ProfileSelectionChanged##2');" /><br />
+    <dx:ASPxRadioButton ID="rdProfile0" runat="server" Text="Inherit from parent" GroupName="rdProfile" onclick="__doPostBack('','ProfileSelectionChanged##0');" /><br />
+    <dx:ASPxRadioButton ID="rdProfile1" runat="server" Text="Custom" GroupName="rdProfile" onclick="__doPostBack('','ProfileSelectionChanged##1');" /><br />
+    <dx:ASPxRadioButton ID="rdProfile2" runat="server" Text="From template" GroupName="rdProfile" onclick="__doPostBack('','ProfileSelectionChanged##2');" /><br />
     <dx:ASPxComboBox ID="cbProfileTemplate" runat="server" /><br />
     <dx:ASPxGridView ID="gvProfile" runat="server" /><br />
   </fieldset>
@@ -96,9 +96,9 @@
     <dx:ASPxRadioButtonList ID="rgdIndex" runat="server" /><br />
   </fieldset>
   <fieldset id="tabSecurity"><legend>Security</legend>
-    <dx:ASPxRadioButton ID="rdSecurity0" runat="server" Text="Security0" GroupName="rdSecurity" onclick="__doPostBack('','SecuritySelectionChanged##0');" /><br />
-    <dx:ASPxRadioButton ID="rdSecurity1" runat="server" Text="Security1" GroupName="rdSecurity" onclick="__doPostBack('','SecuritySelectionChanged##1');" /><br />
-    <dx:ASPxRadioButton ID="rdSecurity2" runat="server" Text="Security2" GroupName="rdSecurity" onclick="__doPostBack('','SecuritySelectionChanged##2');" /><br />
+    <dx:ASPxRadioButton ID="rdSecurity0" runat="server" Text="Inherit from parent" GroupName="rdSecurity" onclick="__doPostBack('','SecuritySelectionChanged##0');" /><br />
+    <dx:ASPxRadioButton ID="rdSecurity1" runat="server" Text="Custom" GroupName="rdSecurity" onclick="__doPostBack('','SecuritySelectionChanged##1');" /><br />
+    <dx:ASPxRadioButton ID="rdSecurity2" runat="server" Text="From template" GroupName="rdSecurity" onclick="__doPostBack('','SecuritySelectionChanged##2');" /><br />
     <dx:ASPxComboBox ID="cbSecurityTemplate" runat="server" /><br />
     <dx:ASPxGridView ID="gvSecurity" runat="server" KeyFieldName="GUID" OnDataBinding="gvSecurity_DataBinding" /><br />
     <dx:ASPxCheckBox ID="chkSecurity" runat="server" Text="Security" /><br />
@@ -115,9 +115,9 @@
     <dx:ASPxHyperLink ID="hlOwnership" runat="server" />
   </fieldset>
   <fieldset id="tabAudit"><legend>Audit</legend>
-    <dx:ASPxRadioButton ID="rdAudit0" runat="server" Text="Audit0" GroupName="rdAudit" onclick="__doPostBack('','AuditSelectionChanged##0');" /><br />
-    <dx:ASPxRadioButton ID="rdAudit1" runat="server" Text="Audit1" GroupName="rdAudit" onclick="__doPostBack('','AuditSelectionChanged##1');" /><br />
-    <dx:ASPxRadioButton ID="rdAudit2" runat="server" Text="Audit2" GroupName="rdAudit" onclick="__doPostBack('','AuditSelectionChanged##2');" /><br />
+    <dx:ASPxRadioButton ID="rdAudit0" runat="server" Text="Inherit from parent" GroupName="rdAudit" onclick="__doPostBack('','AuditSelectionChanged##0');" /><br />
+    <dx:ASPxRadioButton ID="rdAudit1" runat="server" Text="Custom" GroupName="rdAudit" onclick="__doPostBack('','AuditSelectionChanged##1');" /><br />
+    <dx:ASPxRadioButton ID="rdAudit2" runat="server" Text="From template" GroupName="rdAudit" onclick="__doPostBack('','AuditSelectionChanged##2');" /><br />
     <dx:ASPxComboBox ID="cbAuditTemplate" runat="server" /><br />
     <dx:ASPxPanel ID="ASPxPanel1" runat="server" />
     <dx:ASPxLabel ID="lblAudit" runat="server" Text="Audit" />

@@ -6,7 +6,11 @@
      enables Delete and Restore (the code-behind disables them after each bind). --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
-<head runat="server"><title>Recycle bin</title><link rel="stylesheet" href="css/site.css" /></head>
+<head runat="server"><title>Recycle bin</title><link rel="stylesheet" href="css/site.css" />
+<script type="text/javascript">
+// a focused row (clicked, or kept by the post-back the click makes) enables Delete and Restore
+function RecycleBin_RowFocused(s, e) { if (s.GetFocusedRowIndex() >= 0) ['Delete', 'Restore'].forEach(function (n) { ToolBarRecycleBin.GetItemByName(n).SetEnabled(true); }); }
+</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
@@ -15,7 +19,7 @@
         <dx:MenuItem Name="Delete" Text="Delete" /><dx:MenuItem Name="Restore" Text="Restore" /><dx:MenuItem Name="EmptyBin" Text="Empty recycle bin" />
       </Items></dx:ASPxMenu>
     <asp:UpdatePanel ID="UPRecycleBin" runat="server" UpdateMode="Conditional"><ContentTemplate>
-      <dx:ASPxGridView ID="GrdMain" runat="server" KeyFieldName="FILE_FOLDERID" OnDataBinding="GrdMain_DataBinding" OnHtmlDataCellPrepared="GrdMain_HtmlDataCellPrepared" ClientSideEvents-FocusedRowChanged="function(s,e){ ['Delete', 'Restore'].forEach(function (n) { ToolBarRecycleBin.GetItemByName(n).SetEnabled(true); }); }">
+      <dx:ASPxGridView ID="GrdMain" runat="server" KeyFieldName="FILE_FOLDERID" OnDataBinding="GrdMain_DataBinding" OnHtmlDataCellPrepared="GrdMain_HtmlDataCellPrepared" ClientSideEvents-FocusedRowChanged="RecycleBin_RowFocused" ClientSideEvents-Init="RecycleBin_RowFocused">
         <Columns>
           <dx:GridViewDataTextColumn FieldName="ICON" Caption=" " />
           <dx:GridViewDataTextColumn FieldName="FILEFOLDERNAME" Caption="Name" />
