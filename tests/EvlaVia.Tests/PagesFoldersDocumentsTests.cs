@@ -47,11 +47,14 @@ namespace EvlaVia.Tests
             // once in the bin it is gone from the folder: deleting it again is refused with the page's message
             Assert.Contains("The file or folder no longer exists.", Main("", "DeleteFileFolderList##" + doc + "##true"));
 
-            // the cabinet: itself listed in the bin, what it holds deleted with it
-            Main("", "DeleteFileFolderList##FD00000701##false");
-            Assert.Equal("Y|Y", Sql("SELECT FOLDERDELETEFLAG + '|' + SELFDELETEFLAG FROM FOLDERSTRUCTURE WHERE FOLDERID = 'FD00000701'"));
-            Assert.Equal("Y|N", Sql("SELECT FOLDERDELETEFLAG + '|' + SELFDELETEFLAG FROM FOLDERSTRUCTURE WHERE FOLDERID = 'FD00000702'"));
+            // a cabinet that holds a folder is refused (ISDRAWER: the code deletes empty cabinets only); the folder: itself
+            // listed in the bin, what it holds deleted with it; then the empty cabinet (DeleteDrawer removes its row)
+            Assert.Contains("The cabinet is not empty", Main("", "DeleteFileFolderList##FD00000701##false"));
+            Main("", "DeleteFileFolderList##FD00000702##false");
+            Assert.Equal("Y|Y", Sql("SELECT FOLDERDELETEFLAG + '|' + SELFDELETEFLAG FROM FOLDERSTRUCTURE WHERE FOLDERID = 'FD00000702'"));
             Assert.Equal("Y|N", Sql("SELECT FILEDELETEFLAG + '|' + SELFDELETEFLAG FROM CONTAINER WHERE FILEID = '" + kept + "'"));
+            Main("", "DeleteFileFolderList##FD00000701##false");
+            Assert.Null(Sql("SELECT FOLDERDELETEFLAG FROM FOLDERSTRUCTURE WHERE FOLDERID = 'FD00000701'"));
             string main = http.GetStringAsync(site.Url + "Main.aspx").Result;
             string root = Post("Main.aspx", main, new Dictionary<string, string> { { "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##" }, { "TreeMain", "0" } });
             Assert.DoesNotMatch(">Drafts</a>", root);
