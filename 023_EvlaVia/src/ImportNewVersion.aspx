@@ -15,11 +15,12 @@
   <dx:ASPxLabel ID="ASPxLabel2" runat="server" Text="Version notes" />
   <dx:ASPxTextBox ID="TxtCheckInVersionNotes" runat="server" />
   <dx:ASPxButton ID="btnOK" runat="server" Text="OK" />
-  <dx:ASPxButton ID="btnCCancel" runat="server" Text="Cancel" AutoPostBack="false" />
-  <dx:ASPxPopupControl ID="UploadProgress" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl1" runat="server" /></dx:ASPxPopupControl>
+  <dx:ASPxButton ID="btnCCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ if (parent.HideGeneralWindow) parent.HideGeneralWindow(); }" />
+  <dx:ASPxPopupControl ID="UploadProgress" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl1" runat="server">
   <dx:ASPxProgressBar ID="pbProgressing" runat="server" />
   <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" />
   <dx:ASPxPanel ID="pnlProgressingInfo" runat="server"><dx:PanelContent ID="PanelContent4" runat="server" /></dx:ASPxPanel>
+  </dx:PopupControlContentControl></dx:ASPxPopupControl>
   <dx:ASPxPopupControl ID="WinMessage" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl9" runat="server" /></dx:ASPxPopupControl>
 </form>
 </body>

@@ -146,13 +146,14 @@
   <dx:ASPxPopupControl ID="popupControl" runat="server" />
   <dx:PopupControlContentControl ID="PopupControlContentControl4" runat="server" />
   <dx:ASPxImage ID="ASPxImage2" runat="server" />
-  <dx:ASPxPopupControl ID="ASPxPopupControl4" runat="server" />
-  <dx:PopupControlContentControl ID="PopupControlContentControl10" runat="server" />
+  <%-- the upload progress (shown by its popup while files go up) --%>
+  <dx:ASPxPopupControl ID="ASPxPopupControl4" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl10" runat="server">
   <dx:ASPxLabel ID="lblUploadedFiles" runat="server" />
   <dx:ASPxLabel ID="lblUploadedFileLength" runat="server" />
   <dx:ASPxProgressBar ID="ASPxProgressBar2" runat="server" />
   <dx:ASPxLabel ID="lblEstimatedTime" runat="server" />
   <dx:ASPxLabel ID="lblSpeed" runat="server" />
+  </dx:PopupControlContentControl></dx:ASPxPopupControl>
   <dx:ASPxPopupControl ID="ReportWindow" runat="server" />
   <dx:PopupControlContentControl ID="PopupControlContentControl12" runat="server" />
   <dx:ASPxPopupControl ID="lstReportSelection" runat="server" />
