@@ -122,3 +122,11 @@ GO
 -- Server Manager shows a new repository's (frmServer: local save allowed, save override off).
 INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('MSOFFICERMVLOCALSAVE', 'FALSE'), ('MSOFFICESAVEOVERRIDE', 'FALSE')
 GO
+-- 015 (its database update gives each user a 'SearchOptions' row keyed by the user's ID, with these values): the
+-- administrator's search options, which the web client's search box (Main's btnSearchMain_Click) and Options read.
+INSERT INTO SAVESEARCH (SSNO, SSNAME, CONDFLG, SFNAME, SDESC, SCONT, SVERSION, SPATH, FILECREATED, CHECKEDBY, FROM_DT,
+    THROUGH_DT, FILEMODE, DAYS, SIZEMODE, FSIZE, OWNERID, SPROFILE, STEXT, VERSION, SEARCHTEXT, SNOTE, FLAGNAME,
+    SFOLDERFILE, SOWNER, SECURITY, TYPEOFSEARCH, SHOWCRITERIA)
+VALUES ('UR0001', 'SearchOptions', '0', 'Y', 'Y', 'N', 'N', 'FOCUSEDFOLDER', 'N', 'N', NULL, NULL, NULL, NULL,
+    NULL, NULL, NULL, '0', NULL, NULL, NULL, 'Y', NULL, 1, 'UR0001', '0', '1', 'N')
+GO

@@ -47,15 +47,16 @@
   <asp:UpdatePanel ID="UPSearchTree" runat="server" UpdateMode="Conditional" OnUnload="UPSearchTree_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dxtl:ASPxTreeList ID="SearchTree" runat="server" KeyFieldName="ID" ParentFieldName="PARENTID" />
   <asp:UpdatePanel ID="UPBtnSearch" runat="server" UpdateMode="Conditional" OnUnload="UPBtnSearch_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-  <dx:ASPxButton ID="btnSaveSearchMain" runat="server" />
-  <dx:ASPxButton ID="btnRefineSearchMain" runat="server" />
+  <dx:ASPxButton ID="btnSaveSearchMain" runat="server" Text="Save search" />
+  <dx:ASPxButton ID="btnRefineSearchMain" runat="server" Text="Refine search" />
   <asp:UpdatePanel ID="UpTopFreeSearch" runat="server" UpdateMode="Conditional" OnUnload="UpTopFreeSearch_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <asp:Panel ID="explorerToolbar" runat="server"></asp:Panel>
-  <dx:ASPxButton ID="btnHome" runat="server" />
+  <dx:ASPxButton ID="btnHome" runat="server" Text="Home" />
   <dx:ASPxMenu ID="mnuSaveSearch" runat="server" />
   <dx:ASPxButtonEdit ID="btnSearchMain_new1" runat="server" />
   <dx:ASPxButtonEdit ID="btnSearchMain_new2" runat="server" />
-  <dx:ASPxButton ID="btnSearchOptions" runat="server" />
+  <input type="button" id="btnSearchGo" value="Search" onclick="mnuSearch()" />
+  <dx:ASPxButton ID="btnSearchOptions" runat="server" Text="Search options" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ mnuOpen('Options.aspx', 'Search options'); }" />
   <table><tr><td id="searchsep" runat="server"></td></tr></table>
   <dx:ASPxButton ID="btnAdvanceSearch" runat="server" Text="Advanced search" AutoPostBack="false" ClientSideEvents-Click="OnAdvanceSearchClick" />
   <dx:ASPxButton ID="btnProfileSearch" runat="server" Text="Profile search" AutoPostBack="false" ClientSideEvents-Click="OnProfileSearchClick" />
@@ -66,10 +67,10 @@
   <dx:ASPxMenu ID="mnuExporter" runat="server" />
   <asp:Panel ID="sharelinkToolbar" runat="server"></asp:Panel>
   <dx:ASPxMenu ID="SharedLinkToolbar" runat="server"><Items><dx:MenuItem Name="TINEWSL" Text="New shared link" /><dx:MenuItem Name="TIEDITSL" Text="Edit" /><dx:MenuItem Name="TIDELETESL" Text="Delete" /><dx:MenuItem Name="TIEXPIRYSL" Text="Expiry" /><dx:MenuItem Name="TIRESENDSL" Text="Resend" /><dx:MenuItem Name="TIREPORTSL" Text="Report" /><dx:MenuItem Name="TINEWRL" Text="New request link" /><dx:MenuItem Name="TINEWSR" Text="New signature request" /><dx:MenuItem Name="TISUMMARYSR" Text="Summary" /><dx:MenuItem Name="TICANCELREQSR" Text="Cancel request" /><dx:MenuItem Name="TISIGNCERT" Text="Signing certificate" /></Items></dx:ASPxMenu>
-  <dx:ASPxButton ID="btnShowHideLink" runat="server" />
-  <dx:ASPxLabel ID="lblSR" runat="server" />
+  <dx:ASPxButton ID="btnShowHideLink" runat="server" Text="Show/hide" />
+  <dx:ASPxLabel ID="lblSR" runat="server" Text="Show" />
   <dx:ASPxComboBox ID="cmbSR" runat="server" SelectedIndex="0"><Items><dx:ListEditItem Text="Last 90 days" Value="90" /><dx:ListEditItem Text="Last 180 days" Value="180" /><dx:ListEditItem Text="All" Value="All" /></Items></dx:ASPxComboBox>
-  <dx:ASPxButton ID="btnShowHideSR" runat="server" />
+  <dx:ASPxButton ID="btnShowHideSR" runat="server" Text="Show/hide" />
   <asp:UpdatePanel ID="UPMainTabs" runat="server" UpdateMode="Conditional" OnUnload="UPMainTabs_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxGridViewExporter ID="gvExporter" runat="server" />
   <dx:ASPxGridView ID="GrdMain" runat="server" OnDataBound="GrdMain_DataBound" OnCustomCallback="GrdMain_CustomCallback" OnHtmlDataCellPrepared="GrdMain_HtmlDataCellPrepared" OnHtmlRowCreated="GrdMain_HtmlRowCreated" OnHtmlRowPrepared="GrdMain_HtmlRowPrepared" OnCustomColumnSort="GrdMain_CustomColumnSort" OnInit="GrdMain_Init" OnDataBinding="GrdMain_DataBinding" />
@@ -84,10 +85,10 @@
   <asp:UpdatePanel ID="UPMainPreview" runat="server" UpdateMode="Conditional" OnUnload="UPMainPreview_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxCallbackPanel ID="cbViewer" runat="server" OnCallback="cbpdf_Callback" />
   <dx:ASPxLabel ID="ASPxLabel1" runat="server" />
-  <dx:ASPxButton ID="btnFullScreen" runat="server" />
-  <dx:ASPxButton ID="btnPreviewPDF" runat="server" />
-  <dx:ASPxButton ID="btnDownload" runat="server" />
-  <dx:ASPxButton ID="btnCloseViewer" runat="server" />
+  <dx:ASPxButton ID="btnFullScreen" runat="server" Text="Full screen" />
+  <dx:ASPxButton ID="btnPreviewPDF" runat="server" Text="Preview as PDF" />
+  <dx:ASPxButton ID="btnDownload" runat="server" Text="Download" />
+  <dx:ASPxButton ID="btnCloseViewer" runat="server" Text="Close" />
   <div id="divnoprev" runat="server"></div>
   <asp:Localize ID="Localize2" runat="server" />
   <div id="divmaxpdflimit" runat="server"></div>
@@ -99,15 +100,15 @@
   <uc:dvEmailReader ID="dvemailreader1" runat="server" />
   <uc:PDFViewer ID="pdfviewer1" runat="server" />
   <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional" OnUnload="UpdatePanel1_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-  <dx:ASPxButton ID="btnProfile" runat="server" />
+  <dx:ASPxButton ID="btnProfile" runat="server" Text="Profile" />
   <dx:ASPxButton ID="btnNotes" runat="server" Text="Notes" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ ShowNotesPanel(); }" /></dx:ASPxButton>
   <dx:ASPxButton ID="btnTask" runat="server" Text="Tasks" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ var cell = document.querySelector('#GrdMain tr.dxgvFocusedRow td[data-field=PATH]'); window.open('Task_Show_RightPnl.aspx?FID=' + encodeURIComponent(cell ? cell.textContent.split('\\').pop() : ''), 'Tasks'); }" /></dx:ASPxButton>
-  <dx:ASPxButton ID="btnPreivew" runat="server" />
+  <dx:ASPxButton ID="btnPreivew" runat="server" Text="Preview" />
   <asp:UpdatePanel ID="UpFooter" runat="server" UpdateMode="Conditional" OnUnload="UpFooter_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxLabel ID="stbarLic" runat="server" />
   <dx:ASPxLabel ID="stbarUser" runat="server" />
   <dx:ASPxCallbackPanel ID="cbPnlMenu" runat="server" />
-  <dx:ASPxPopupMenu ID="ContextMenuMainGrid" runat="server" ClientSideEvents-ItemClick="OnMainMenuItemClick"><Items><dx:MenuItem Name="Properties" Text="Properties" /><dx:MenuItem Name="Profile" Text="Profile" /><dx:MenuItem Name="Rename" Text="Rename" /><dx:MenuItem Name="Security" Text="Security" /><dx:MenuItem Name="Relation" Text="Relations" /><dx:MenuItem Name="Ownership" Text="Ownership" /><dx:MenuItem Name="ChangeOwner" Text="Change owner" /><dx:MenuItem Name="NewVersion" Text="New version" /><dx:MenuItem Name="Versions" Text="Versions" /><dx:MenuItem Name="Notes" Text="Notes" /><dx:MenuItem Name="Task" Text="Task" /><dx:MenuItem Name="Workflow" Text="Workflow" /><dx:MenuItem Name="QuickEmail" Text="E-mail" /><dx:MenuItem Name="TIDownload" Text="Download" /><dx:MenuItem Name="TIDelete" Text="Delete" /><dx:MenuItem Name="DocumentStatus" Text="Status"><Items><dx:MenuItem Name="Clear Status" Text="Clear Status" /></Items></dx:MenuItem><dx:MenuItem Name="EmailTemplate" Text="Email template" /></Items></dx:ASPxPopupMenu>
+  <dx:ASPxPopupMenu ID="ContextMenuMainGrid" runat="server" ClientSideEvents-ItemClick="OnMainMenuItemClick"><Items><dx:MenuItem Name="Properties" Text="Properties" /><dx:MenuItem Name="Profile" Text="Profile" /><dx:MenuItem Name="Rename" Text="Rename" /><dx:MenuItem Name="Security" Text="Security" /><dx:MenuItem Name="Relation" Text="Relations" /><dx:MenuItem Name="Ownership" Text="Ownership" /><dx:MenuItem Name="ChangeOwner" Text="Change owner" /><dx:MenuItem Name="CheckOut" Text="Check out" /><dx:MenuItem Name="UndoCheckOut" Text="Undo Checkout" /><dx:MenuItem Name="NewVersion" Text="New version" /><dx:MenuItem Name="Versions" Text="Versions" /><dx:MenuItem Name="Notes" Text="Notes" /><dx:MenuItem Name="Task" Text="Task" /><dx:MenuItem Name="Workflow" Text="Workflow" /><dx:MenuItem Name="QuickEmail" Text="E-mail" /><dx:MenuItem Name="TIDownload" Text="Download" /><dx:MenuItem Name="TIDelete" Text="Delete" /><dx:MenuItem Name="DocumentStatus" Text="Status"><Items><dx:MenuItem Name="Clear Status" Text="Clear Status" /></Items></dx:MenuItem><dx:MenuItem Name="EmailTemplate" Text="Email template" /></Items></dx:ASPxPopupMenu>
   <dx:ASPxPopupMenu ID="ContextMenuWFGrid" runat="server" ClientSideEvents-ItemClick="function(s, e) { ContextMenuWFGrid_ItemClick(e.item.name); }"><Items><dx:MenuItem Name="Next Action" Text="Next action" /><dx:MenuItem Name="DELEGATE" Text="Delegate" /><dx:MenuItem Name="WFDocsList" Text="Documents" /><dx:MenuItem Name="Workflow History" Text="History" /><dx:MenuItem Name="Cancel Workflow" Text="Cancel workflow" /><dx:MenuItem Name="TAKEOWNERSHIP" Text="Take ownership" /><dx:MenuItem Name="Priority" Text="Priority" /></Items></dx:ASPxPopupMenu>
   <dx:ASPxPopupMenu ID="MnuWFAttachement" runat="server" />
   <dx:ASPxPopupMenu ID="ContextMenuShareLink" runat="server" />
@@ -145,13 +146,14 @@
   <dx:ASPxPopupControl ID="popupControl" runat="server" />
   <dx:PopupControlContentControl ID="PopupControlContentControl4" runat="server" />
   <dx:ASPxImage ID="ASPxImage2" runat="server" />
-  <dx:ASPxPopupControl ID="ASPxPopupControl4" runat="server" />
-  <dx:PopupControlContentControl ID="PopupControlContentControl10" runat="server" />
+  <%-- the upload progress (shown by its popup while files go up) --%>
+  <dx:ASPxPopupControl ID="ASPxPopupControl4" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl10" runat="server">
   <dx:ASPxLabel ID="lblUploadedFiles" runat="server" />
   <dx:ASPxLabel ID="lblUploadedFileLength" runat="server" />
   <dx:ASPxProgressBar ID="ASPxProgressBar2" runat="server" />
   <dx:ASPxLabel ID="lblEstimatedTime" runat="server" />
   <dx:ASPxLabel ID="lblSpeed" runat="server" />
+  </dx:PopupControlContentControl></dx:ASPxPopupControl>
   <dx:ASPxPopupControl ID="ReportWindow" runat="server" />
   <dx:PopupControlContentControl ID="PopupControlContentControl12" runat="server" />
   <dx:ASPxPopupControl ID="lstReportSelection" runat="server" />
@@ -163,8 +165,8 @@
   <dx:ASPxComboBox ID="AssignPComboBox" runat="server" />
   <dx:ASPxGridLookup ID="ASPxGridLookup1" runat="server" OnDataBinding="ASPxGridLookup1_DataBinding" />
   <dx:ASPxSpinEdit ID="versionSpinedit" runat="server" />
-  <dx:ASPxButton ID="lstOk" runat="server" />
-  <dx:ASPxButton ID="lstCancel" runat="server" />
+  <dx:ASPxButton ID="lstOk" runat="server" Text="OK" />
+  <dx:ASPxButton ID="lstCancel" runat="server" Text="Cancel" />
   <dx:ASPxPopupControl ID="GeneralWindowWFDesigner" runat="server" />
   <dx:PopupControlContentControl ID="PopupControlContentControl14" runat="server" />
   <dx:ASPxPopupControl ID="GeneralWindowEditDocument" runat="server" />
@@ -181,7 +183,7 @@
   <dx:ASPxLabel ID="lblCurrentTheme" runat="server" />
   <dx:ASPxListBox ID="lstTheme" runat="server" />
   <dx:ASPxLabel ID="ASPxLabel5" runat="server" />
-  <dx:ASPxButton ID="btnChange" runat="server" />
+  <dx:ASPxButton ID="btnChange" runat="server" Text="Change" />
   <dx:ASPxTextBox ID="txtCopyLink" runat="server" />
 </form>
 </body>
