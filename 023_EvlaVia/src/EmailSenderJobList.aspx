@@ -33,7 +33,16 @@
   <dx:ASPxDateEdit ID="dtval" runat="server" />
   <dx:ASPxButton ID="btnEmailLogs" runat="server" Text="Delete log" AutoPostBack="false" ClientSideEvents-Click="function(){Post('DeleteLogs##'+document.getElementById('dtval').value);}" />
   <asp:UpdatePanel ID="upEmailLog" runat="server" UpdateMode="Conditional" OnUnload="UP_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-  <dx:ASPxGridView ID="gvEmailLog" runat="server" KeyFieldName="ID" />
+  <dx:ASPxGridView ID="gvEmailLog" runat="server" KeyFieldName="ID">
+    <Columns>
+      <dx:GridViewDataTextColumn FieldName="JOBNAME" Caption="Job" />
+      <dx:GridViewDataTextColumn FieldName="STATUS" Caption="Status" />
+      <dx:GridViewDataTextColumn FieldName="SENTDATE" Caption="Sent" />
+      <dx:GridViewDataTextColumn FieldName="FROMEMAIL" Caption="From" />
+      <dx:GridViewDataTextColumn FieldName="TOEMAIL" Caption="To" />
+      <dx:GridViewDataTextColumn FieldName="SUBJECT" Caption="Subject" />
+    </Columns>
+  </dx:ASPxGridView>
   <asp:UpdatePanel ID="upChildPanel" runat="server" UpdateMode="Conditional" OnUnload="upChildPanel_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxPageControl ID="ASPxPageControl1" runat="server" />
   <dx:ASPxLabel ID="lblAttachments" runat="server" Text="Attachments" />

@@ -5,14 +5,19 @@
      "FILLGROUPS", "FILLEXTUSERS", ...; UsersGroups.Page_Load). New/Edit open NewUser.aspx and NewGroup.aspx. --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
-<head runat="server"><title>Users and groups</title><link rel="stylesheet" href="css/site.css" /><script type="text/javascript">function HideProcessWindow() { }</script></head>
+<head runat="server"><title>Users and groups</title><link rel="stylesheet" href="css/site.css" /><script type="text/javascript">function HideProcessWindow() { }
+  function Post(arg) { __doPostBack('', arg); }
+  // the licence checks' answers (UsersGroups.Page_Load registers them): the new user's page for its kind
+  function AllowConCreate() { window.open('NewUser.aspx?ACTIONTYPE=1&UserType=ConcurrentUser', '_blank'); }
+  function AllowConADCreate(r) { if (r == 'T') window.open('AddADUsers.aspx?UserType=ConcurrentUser&READONLYFORADD=F', '_blank'); }
+</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
   <dx:ASPxPopupControl ID="popupDeleteUser" runat="server" />
   <dx:ASPxComboBox ID="cmbUsers" runat="server" />
-  <dx:ASPxButton ID="btnConfirmDelete" runat="server" AutoPostBack="false" Text="ConfirmDelete" />
-  <dx:ASPxButton ID="btnCancelDelete" runat="server" AutoPostBack="false" Text="CancelDelete" />
+  <dx:ASPxButton ID="btnConfirmDelete" runat="server" AutoPostBack="false" Text="Delete" />
+  <dx:ASPxButton ID="btnCancelDelete" runat="server" AutoPostBack="false" Text="Cancel" />
   <dx:ASPxGridViewExporter ID="exporter" runat="server" />
   <asp:UpdatePanel ID="UpdateTab" runat="server" UpdateMode="Conditional" OnUnload="UpdateTab_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxPanel ID="pnlMenu" runat="server" />
@@ -44,48 +49,48 @@
   <dx:ASPxGridView ID="gvExtUser" runat="server" OnDataBinding="gvExtUser_DataBinding" />
   <dx:ASPxLabel ID="lblExtUserCnt" runat="server" />
   <dx:ASPxLabel ID="lblExtUserCntAns" runat="server" />
-  <dx:ASPxButton ID="btnExtNew" runat="server" AutoPostBack="false" Text="ExtNew" />
-  <dx:ASPxButton ID="btnExtEdit" runat="server" AutoPostBack="false" Text="ExtEdit" />
-  <dx:ASPxButton ID="btnExtDelete" runat="server" AutoPostBack="false" Text="ExtDelete" />
+  <dx:ASPxButton ID="btnExtNew" runat="server" AutoPostBack="false" Text="New" />
+  <dx:ASPxButton ID="btnExtEdit" runat="server" AutoPostBack="false" Text="Edit" />
+  <dx:ASPxButton ID="btnExtDelete" runat="server" AutoPostBack="false" Text="Delete" />
   <asp:UpdatePanel ID="UPConUsers" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxPageControl ID="pageConUsers" runat="server" />
   <dx:ASPxGridView ID="gvConUsers" runat="server" OnDataBinding="gvConUsers_DataBinding" />
   <dx:ASPxLabel ID="lblConcUserCnt" runat="server" />
   <dx:ASPxLabel ID="lblConcUserCntAns" runat="server" />
-  <dx:ASPxButton ID="btnConNew" runat="server" AutoPostBack="false" Text="ConNew" />
-  <dx:ASPxButton ID="btnConEdit" runat="server" AutoPostBack="false" Text="ConEdit" />
-  <dx:ASPxButton ID="btnConcDelete" runat="server" AutoPostBack="false" Text="ConcDelete" />
+  <dx:ASPxButton ID="btnConNew" runat="server" AutoPostBack="false" Text="New" ClientSideEvents-Click="function(){Post('CONVALIDATION');}" />
+  <dx:ASPxButton ID="btnConEdit" runat="server" AutoPostBack="false" Text="Edit" />
+  <dx:ASPxButton ID="btnConcDelete" runat="server" AutoPostBack="false" Text="Delete" />
   <dx:ASPxGridView ID="gvConADUsers" runat="server" OnDataBinding="gvConADUsers_DataBinding" />
   <dx:ASPxLabel ID="lblConcADUserCnt" runat="server" />
   <dx:ASPxLabel ID="lblConcADUserCntAns" runat="server" />
-  <dx:ASPxButton ID="btnConAdd" runat="server" AutoPostBack="false" Text="ConAdd" />
+  <dx:ASPxButton ID="btnConAdd" runat="server" AutoPostBack="false" Text="Add" ClientSideEvents-Click="function(){Post('CONADVALIDATION');}" />
   <asp:UpdatePanel ID="UPConnecteduser" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxGridView ID="gvConnectedUser" runat="server" OnDataBinding="gvConnectedUser_DataBinding" />
   <dx:ASPxLabel ID="lblConnectedUserCnt" runat="server" />
   <dx:ASPxLabel ID="lblConnectedUserCntAns" runat="server" />
-  <dx:ASPxButton ID="btnRefreshConuser" runat="server" AutoPostBack="false" Text="RefreshConuser" />
-  <dx:ASPxButton ID="btnDeleteConUser" runat="server" AutoPostBack="false" Text="DeleteConUser" />
+  <dx:ASPxButton ID="btnRefreshConuser" runat="server" AutoPostBack="false" Text="Refresh" ClientSideEvents-Click="function(){Post('REFRESHCONNECTEDUSER');}" />
+  <dx:ASPxButton ID="btnDeleteConUser" runat="server" AutoPostBack="false" Text="Disconnect" />
   <asp:UpdatePanel ID="UPConnectionLog" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxLabel ID="lbltitel" runat="server" />
   <dx:ASPxDateEdit ID="dateeditlog" runat="server" />
-  <dx:ASPxButton ID="btnDeleteLog" runat="server" AutoPostBack="false" Text="DeleteLog" />
+  <dx:ASPxButton ID="btnDeleteLog" runat="server" AutoPostBack="false" Text="Delete log" ClientSideEvents-Click="function(){Post('DELETECONNECTIONLOG');}" />
   <dx:ASPxGridView ID="gvConnectionLog" runat="server" OnDataBinding="gvConnectionLog_DataBinding" OnHtmlRowPrepared="gvConnectionLog_HtmlRowPrepared" />
   <asp:UpdatePanel ID="upPanelLoginAttempts" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxPanel ID="ASPxPanel1" runat="server" />
   <dx:ASPxCheckBox ID="chkLoginAttempts" runat="server" />
   <dx:ASPxLabel ID="lblNote" runat="server" />
   <dx:ASPxSpinEdit ID="txtLoginAttempts" runat="server" />
-  <dx:ASPxButton ID="btnSaveLoginAttempts" runat="server" AutoPostBack="false" Text="SaveLoginAttempts" />
+  <dx:ASPxButton ID="btnSaveLoginAttempts" runat="server" AutoPostBack="false" Text="Save" ClientSideEvents-Click="function(){Post('LOGINATTEMPTS');}" />
   <dx:ASPxPanel ID="ASPxPanel2" runat="server" />
   <dx:ASPxLabel ID="ASPxLabel1" runat="server" />
   <dx:ASPxCheckBox ID="chkApp" runat="server" />
   <dx:ASPxCheckBox ID="chkEmail" runat="server" />
   <dx:ASPxCheckBox ID="chkRemem" runat="server" />
   <dx:ASPxSpinEdit ID="spnRemem" runat="server" />
-  <dx:ASPxButton ID="btnSaveTWOFASettings" runat="server" AutoPostBack="false" Text="SaveTWOFASettings" />
+  <dx:ASPxButton ID="btnSaveTWOFASettings" runat="server" AutoPostBack="false" Text="Save" ClientSideEvents-Click="function(){Post('SAVETWOFASETTINGS');}" />
   <dx:ASPxLabel ID="ASPxLabel2" runat="server" />
   <dx:ASPxComboBox ID="cmbUser" runat="server" />
-  <dx:ASPxButton ID="btnResetUserTwoFA" runat="server" AutoPostBack="false" Text="ResetUserTwoFA" />
+  <dx:ASPxButton ID="btnResetUserTwoFA" runat="server" AutoPostBack="false" Text="Reset" ClientSideEvents-Click="function(){Post('RESETUSERTWOFA');}" />
   <dx:ASPxPopupControl ID="GeneralWindow" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl4" runat="server" /></dx:ASPxPopupControl>
   <dx:ASPxPopupControl ID="WinMessage" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl9" runat="server" /></dx:ASPxPopupControl>
 </form>

@@ -100,11 +100,11 @@ namespace EvlaVia
                    string strFPID = "";
                    if (param[1].ToString().StartsWith("FL"))
                    {
-                       strFPID = (string)objDB.cmdExecuteScalar("SELECT PROFID FROM CONTAINER WHERE FILEID='" + param[1].ToString().Replace("'", "''") + "'", false);
+                       strFPID = Convert.ToString(objDB.cmdExecuteScalar("SELECT PROFID FROM CONTAINER WHERE FILEID='" + param[1].ToString().Replace("'", "''") + "'", false));
                    }
                    else if (param[1].ToString().StartsWith("FD"))
                    {
-                       strFPID = (string)objDB.cmdExecuteScalar("SELECT PROFID FROM FOLDERSTRUCTURE WHERE FOLDERID='" + param[1].ToString().Replace("'", "''") + "'", false);
+                       strFPID = Convert.ToString(objDB.cmdExecuteScalar("SELECT PROFID FROM FOLDERSTRUCTURE WHERE FOLDERID='" + param[1].ToString().Replace("'", "''") + "'", false));
                    }
                    objDB.closeConnection();
                    // the item's running workflow (its newest instance, neither completed nor cancelled) picks the menu's mode; the result names it

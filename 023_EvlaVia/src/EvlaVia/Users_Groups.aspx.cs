@@ -1392,6 +1392,8 @@ namespace EvlaVia
             try
             {
                 string[] stArr = clsSocket.GETALLUSERCOUNT().Split(',');
+                if (stArr.Length < 8)
+                    return;   // the licence server gave no counts: none are allowed (the counts stay 0)
                 dv_blnTrail = Convert.ToBoolean(stArr[1]);
 
                 // This variable is used to restrict the login
