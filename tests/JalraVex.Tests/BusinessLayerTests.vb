@@ -9,10 +9,12 @@ Public Class BusinessLayerTests
     <Fact>
     Public Sub ShareLinkSavedAndRead()
         Dim s As New MelranexSharedLink.ShareLink With {.TOKENID = "TOKSHARE1", .USERID = "UR0001", .SUBJECT = "Bills",
-            .DOCUMENTID = "FL00000001", .RECIPIENTS = "a@b.com", .WATERMARKID = ""}
+            .DOCUMENTID = "FL00000001", .RECIPIENTS = "a@b.com", .WATERMARKID = "", .REQUIREPASSWORD = True, .PASSWORD = "share-secret"}
         Assert.True(s.SaveSharedLink(SharedSaveMode.Insert, s))
         Dim r As New MelranexSharedLink.ShareLink("TOKSHARE1")
         Assert.Equal("Bills", r.SUBJECT)
+        ' kept encrypted, as the web's link login (sharedlogin) encrypts the typed password to compare it
+        Assert.Equal(GalbeRio.ModMain.EncryptString("share-secret", "1m22vvv5"), r.PASSWORD)
         Assert.Equal("report.pdf", r.DOCUMENTS)
         Assert.Equal(1, r.GetSharedListing(DataListFormat.AllListing, "UR0001").Rows.Count)
     End Sub
@@ -20,9 +22,12 @@ Public Class BusinessLayerTests
     <Fact>
     Public Sub RequestLinkSavedExpiredAndListed()
         Dim q As New MelranexRequestLink.RequestLink With {.TOKENID = "TOKREQ1", .CREATEDBY = "UR0001", .LOCATIONPATH = "\Bills",
-            .DESTFOLDERID = "FD00000001", .TITLE = "Send invoices", .EMAILEDTO = "v@x.com"}
+            .DESTFOLDERID = "FD00000001", .TITLE = "Send invoices", .EMAILEDTO = "v@x.com", .REQUIREPASSWORD = True, .PASSWORD = "upload-secret"}
         Assert.True(q.SaveRequestLink(RequestSaveMode.Insert, q))
         Assert.Equal("Send invoices", New MelranexRequestLink.RequestLink("TOKREQ1").TITLE)
+        ' stored encrypted, read back as typed (the upload page compares it so)
+        Assert.NotEqual("upload-secret", SqlServerFixture.Scalar("SELECT PASSWORD FROM REQUEST_LINKS WHERE TOKENID='TOKREQ1'"))
+        Assert.Equal("upload-secret", New MelranexRequestLink.RequestLink("TOKREQ1").PASSWORD)
         Assert.True(q.SaveRequestLink(RequestSaveMode.Expire, q))
         Assert.Equal(0, q.GetRequestListing(RequestDataListFormat.AllListing, "UR0001").Rows.Count)
         Assert.Equal(1, q.GetRequestListing(RequestDataListFormat.OnlyExpired, "UR0001").Rows.Count)
@@ -40,11 +45,17 @@ Public Class BusinessLayerTests
     End Sub
 
     <Fact>
-    Public Sub SignRequestStopsAtThePlaceholderKey()
-        ' The password is encrypted with a key that is a placeholder here, so the request is not sent.
-        Dim m As New SignRequestMaster With {.UserID = "UR0001", .Message = "Sign"}
-        Assert.False(m.CreateNewSignRequest("TOKSIGN1"))
-        Assert.Equal(0, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM SIGNREQUEST_MASTER")))
+    Public Sub SignRequestSavedWithItsPasswordAndLoaded()
+        ' The password is stored encrypted and read back decrypted when the request is loaded.
+        Dim m As New SignRequestMaster With {.TokenID = "TOKSIGN1", .UserID = "UR0001", .Message = "Sign", .Notify = "", .ReqPswd = True, .Password = "sign-secret",
+            .SignRecipient = {New SignRequest_Recipients With {.SubTokenID = "SUBSIGN1", .Recp_Order = "0", .RecipientEmailID = "c@d.com", .RecipientName = "Carl", .status = "1"}},
+            .SignFileInfo = {New SignRequest_FileInfo With {.FileID = "FL00000001", .FileNamePath = "report.pdf"}},
+            .SignInfo = {New SignRequestSignInfo With {.FieldType = "Sign", .SignLocation = "1,1", .SignSize = "1,1", .SubTokenID = "SUBSIGN1", .FileID = "FL00000001", .PageNum = "1"}}}
+        Assert.True(m.CreateNewSignRequest("TOKSIGN1"))
+        Assert.NotEqual("sign-secret", SqlServerFixture.Scalar("SELECT PASSWORD FROM SIGNREQUEST_MASTER WHERE TOKENID='TOKSIGN1'"))
+        Dim l As New SignRequestMaster With {.TokenID = "TOKSIGN1"}
+        Assert.True(l.GetAllDetailsSignRequest("TOKSIGN1", 0))
+        Assert.Equal("sign-secret", l.Password)
     End Sub
 
     <Fact>

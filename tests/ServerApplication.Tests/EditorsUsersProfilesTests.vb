@@ -18,7 +18,7 @@ Public Class EditorsUsersProfilesTests
         Connect(fx)
         ' The administrator as setup leaves it.
         If CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM USERMASTER WHERE USERID='UR0001'")) = 0 Then
-            SqlServerFixture.Scalar("INSERT INTO USERMASTER (USERID,USERNAME,DELFLAG,ACTIVE,AUTHENTICATION,USERTYPE,READONLYUSER,PASSWARD) VALUES ('UR0001','ADMIN','1',1,0,0,0,'')")
+            SqlServerFixture.Scalar("INSERT INTO USERMASTER (USERID,USERNAME,DELFLAG,ACTIVE,AUTHENTICATION,USERTYPE,READONLYUSER,PASSWARD) VALUES ('UR0001','ADMIN','1',1,0,0,0,@p0)", GalbeRio.ModMain.EncryptString("admin", "1m22vvv5"))
         End If
         If CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM GROUPMASTER WHERE GROUPID='GR0001'")) = 0 Then
             SqlServerFixture.Scalar("INSERT INTO GROUPMASTER (GROUPID,GROUPNAME) VALUES ('GR0001','Administrators')")
@@ -54,8 +54,54 @@ Public Class EditorsUsersProfilesTests
                End Sub
     End Function
 
-    ' A new user's password goes through the placeholder key, so users are added here as the directory
-    ' dialog adds them (no password), then edited in the user dialog and deleted.
+    ' The Server Manager's login with a password: the dialog that closes when it is taken gives OK and shows no message.
+    Private Shared Function LogsIn(ByVal name As String, ByVal pwd As String) As Boolean
+        Dim l As New frmLogin
+        l.Show()
+        Fill(l, "txtUserName", name, "txtPasswd", pwd)
+        Using b As New Boxes
+            Boxes.Find(Of SimpleButton)(l, "btnConnect").PerformClick()
+            b.Dispose()
+            LogsIn = l.DialogResult = DialogResult.OK AndAlso b.Texts.Count = 0
+        End Using
+        l.Dispose()
+    End Function
+
+    ' A user added in the user dialog, in the administrators' group, with a password: the Server Manager's login
+    ' takes it and refuses another; the password changed from his dialog is taken from then on.
+    <Fact>
+    Public Sub ANewUsersPasswordAndItsChangeAreTakenByTheLogin()
+        M("strNoOfUsers") = 100 : M("strNoOfUsers_ReadOnly") = 100
+        Dim name As String = "u" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim f As frmServer = Open("frmServer_trvLeft_Node4")
+        Using b As New Boxes(DialogResult.Yes)
+            b.On(Of FrmDVnewuser)(Sub(d)
+                                      Dim groups As CheckedListBoxControl = Boxes.Find(Of CheckedListBoxControl)(d, "chkGroups")
+                                      For i As Integer = 0 To groups.ItemCount - 1
+                                          If groups.Items(i).Value.ToString = "GR0001" Then groups.SetItemChecked(i, True)
+                                      Next
+                                      UserDialog(name, "New User")(d)
+                                  End Sub)
+            Click(f, "cmdAddUser", b)
+            Assert.False(LogsIn(name, "Secret#2026y"))
+            Assert.True(LogsIn(name, "Secret#2026x"))
+            b.On(Of FrmDVnewuser)(Sub(d)
+                                      Boxes.Find(Of SimpleButton)(d, "cmdChangePwd").PerformClick()
+                                      d.Close()
+                                  End Sub)
+            b.On(Of DVUser.FrmChangePassword)(Sub(d)
+                                                  Fill(d, "txtNew", "Secret#2026z", "txtCon", "Secret#2026z")
+                                                  Boxes.Find(Of SimpleButton)(d, "cmdOk").PerformClick()
+                                              End Sub)
+            Focus(View(f, "gdUsers"), "USERNAME", name)
+            Click(f, "cmdEditUser", b)
+        End Using
+        f.Dispose()
+        Assert.False(LogsIn(name, "Secret#2026x"))
+        Assert.True(LogsIn(name, "Secret#2026z"))
+    End Sub
+
+    ' Users are added here as the directory dialog adds them (no password), then edited in the user dialog and deleted.
     <Fact>
     Public Sub UsersAndGroupsAreAddedEditedAndDeleted()
         M("strNoOfUsers") = 100 : M("strNoOfUsers_ReadOnly") = 100
@@ -240,6 +286,7 @@ Public Class EditorsUsersProfilesTests
 
     ' An e-mail capture job with one rule (capture all, the mail filed as PDF in a top folder), added, edited and
     ' deleted from the E-mail Capture tab. The mailbox is not reached: Next is enabled as a verified mailbox leaves it.
+    ' Its password is stored encrypted and shown again when the job is edited.
     <Fact>
     Public Sub EmailCaptureJobsAreAddedEditedAndDeleted()
         Dim name As String = "e" & Guid.NewGuid.ToString("N").Substring(0, 8)
@@ -260,7 +307,8 @@ Public Class EditorsUsersProfilesTests
                                           End Sub)
             b.On(Of frmEmailCapture)(Sub(d)
                                          Fill(d, "txtEmailName", name, "txtServer", "127.0.0.1", "txtUserName", "capture@example.org")
-                                         Boxes.Find(Of LookUpEdit)(d, "lkpMailServer").EditValue = 2
+                                         Boxes.Find(Of LookUpEdit)(d, "lkpMailServer").EditValue = 1
+                                         Fill(d, "txtPassword", "capture-secret")
                                          ' the mailbox's folders, as Verify lists them
                                          Dim folders As ComboBoxEdit = Boxes.Find(Of ComboBoxEdit)(d, "cmbFolder")
                                          folders.Properties.Items.Add("INBOX")
@@ -285,6 +333,7 @@ Public Class EditorsUsersProfilesTests
             b.On(Of frmEmailCapture)(Sub(d)
                                          Assert.Equal(name, Boxes.Find(Of TextEdit)(d, "txtEmailName").Text)
                                          Assert.Equal(1, View(d, "gdRulesList").RowCount)
+                                         Assert.Equal("capture-secret", Boxes.Find(Of TextEdit)(d, "txtPassword").Text)
                                          Fill(d, "txtEmailDescription", "edited")
                                          Boxes.Find(Of SimpleButton)(d, "btnNext1").Enabled = True
                                          Boxes.Find(Of SimpleButton)(d, "btnNext1").PerformClick()

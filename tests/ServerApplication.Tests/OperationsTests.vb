@@ -19,7 +19,7 @@ Public Class OperationsTests
         Using c As New SqlConnection(SqlServerFixture.ConnectionString)
             c.Open()
             SqlServerFixture.Exec(c, "DELETE FROM USERMASTER WHERE USERID IN ('UR0001','UR0002'); DELETE FROM USERGROUP WHERE USERID IN ('UR0001','UR0002'); DELETE FROM CONTAINER; DELETE FROM PROFILE; DELETE FROM FOLDERSTRUCTURE; DELETE FROM AUDITEVENT")
-            SqlServerFixture.Exec(c, "INSERT INTO USERMASTER (USERID,USERNAME,DELFLAG,ACTIVE,AUTHENTICATION,PASSWARD) VALUES ('UR0001','ADMIN','1',1,0,''),('UR0002','mia','1',1,0,'')")
+            SqlServerFixture.Exec(c, "INSERT INTO USERMASTER (USERID,USERNAME,DELFLAG,ACTIVE,AUTHENTICATION,PASSWARD) VALUES ('UR0001','ADMIN','1',1,0,@p0),('UR0002','mia','1',1,0,@p0)", GalbeRio.ModMain.EncryptString("admin", "1m22vvv5"))
             SqlServerFixture.Exec(c, "INSERT INTO USERGROUP (GROUPID,USERID) VALUES ('GR0001','UR0001')")
         End Using
         For Each v As String() In {({"OCRService", "False"}), ({"OCRPDFImports", "False"}), ({"OCRVerNot", "False"}), ({"OCRRunMode", "1"}), ({"TifftoPdf", "False"})}
@@ -83,7 +83,7 @@ Public Class OperationsTests
         Using b As New Boxes
             b.On(Of frmLogin)(Sub(l)
                                   C(Of TextEdit)(l, "txtUserName").Text = "admin"
-                                  C(Of TextEdit)(l, "txtPasswd").Text = "x"
+                                  C(Of TextEdit)(l, "txtPasswd").Text = "admin"
                                   C(Of SimpleButton)(l, "btnConnect").PerformClick()
                               End Sub)
             P(Of DevExpress.XtraBars.BarButtonItem)(f, "popLogOutIn").PerformClick()
@@ -254,7 +254,8 @@ Public Class OperationsTests
         f.Dispose()
     End Sub
 
-    ' 8/9. Others: an Office option is stored for the clients; the Proxy Setting tab hosts its control.
+    ' 8/9. Others: an Office option is stored for the clients; the Proxy Setting tab hosts its control, whose password
+    ' is stored encrypted and shown again when the settings are opened next.
     <Fact>
     Public Sub OthersOptionsAreStoredAndProxyTabHostsItsControl()
         Dim f As frmServer = Open()
@@ -263,6 +264,18 @@ Public Class OperationsTests
         Assert.Equal(C(Of CheckEdit)(f, "chkMsofficeSaveOverride").Checked.ToString.ToUpper, CStr(SqlServerFixture.Scalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='MSOFFICESAVEOVERRIDE'")))
         C(Of DevExpress.XtraTab.XtraTabControl)(f, "tcServer").SelectedTabPage = P(Of DevExpress.XtraTab.XtraTabPage)(f, "tpProxySetting")
         Assert.IsType(Of ucProxySettings)(P(Of Control)(f, "tpProxySetting").Controls.Cast(Of Control).Single)
+        For Each v As String In {"PxSetting", "PxIP", "PxPort", "PxUser", "PxPwd"}
+            fx.SetRegistry(Registry.LocalMachine, ServerKey, v, "")
+        Next
+        Dim proxy As Control = P(Of Control)(f, "tpProxySetting").Controls(0)
+        C(Of TextEdit)(proxy, "txtPassword").Text = "proxy-secret"
+        C(Of Button)(proxy, "cmdOk").PerformClick()
+        Assert.NotEqual("proxy-secret", CStr(Registry.LocalMachine.OpenSubKey(ServerKey).GetValue("PxPwd")))
+        Using again As New Form
+            again.Controls.Add(New ucProxySettings)
+            again.Show()
+            Assert.Equal("proxy-secret", C(Of TextEdit)(again, "txtPassword").Text)
+        End Using
         ' A theme picked in the list is kept for the next start.
         fx.SetRegistry(Registry.LocalMachine, ServerKey, "Skin", "")
         Dim themes As PopupContainerEdit = C(Of PopupContainerEdit)(f, "popUpConThemes")
