@@ -1,0 +1,45 @@
+using System.Collections.Generic;
+using System.Net.Http;
+using System.Text;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>Issue 41: a grid row's right click on a document without a profile, Users and groups opened while the
+    /// licence server refuses its counts, the new task's send button.</summary>
+    [Collection("site")]
+    public class PagesMenusW41Tests : SitePage
+    {
+        public PagesMenusW41Tests(SiteFixture site) : base(site, redirect: false, hidden: true, decode: true) { }
+
+        [Fact]
+        public void ARightClickOnADocumentWithoutAProfileBuildsItsMenu()
+        {
+            string main = LoginToExplorer();
+            var upload = new MultipartFormDataContent();
+            upload.Add(new ByteArrayContent(Encoding.UTF8.GetBytes("memo")), "file", "memo41.txt");
+            string id = http.PostAsync(site.Url + "UploadFile.aspx?FolderID=FD00000001", upload).Result.Content.ReadAsStringAsync().Result.Trim();
+            Assert.Equal("", Sql("SELECT ISNULL(PROFID, '') FROM CONTAINER WHERE FILEID = '" + id + "'"));
+            string menu = Post("Main.aspx", main, new Dictionary<string, string> { { "__EVENTTARGET", "callbackMain" }, { "__EVENTARGUMENT", "WORKFLOW##" + id } });
+            Assert.DoesNotContain("Specified cast is not valid", menu);
+        }
+
+        [Fact]
+        public void UsersAndGroupsOpensWhileTheLicenceServerRefuses()
+        {
+            LoginToExplorer();
+            string page = Get("Users_Groups.aspx");
+            Assert.Contains(">ADMIN<", page);
+            Assert.DoesNotContain("Index was outside the bounds", page);
+            Assert.DoesNotContain(">SaveTWOFASettings<", page);
+            Assert.DoesNotContain("value=\"SaveTWOFASettings\"", page);
+        }
+
+        [Fact]
+        public void ANewTasksButtonSends()
+        {
+            LoginToExplorer();
+            Assert.Matches("name=\"BtnSave\"[^>]*value=\"Send\"", Get("DocumentTask.aspx?TaskType=TO&TID=&FID=FD00000001"));
+        }
+    }
+}
