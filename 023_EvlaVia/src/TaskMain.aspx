@@ -13,6 +13,19 @@
   function ShowTasks(id) { ['btnTaskIn', 'btnTaskOut', 'btnPersonal'].forEach(function (b) { document.getElementById(b + '_Checked').value = b == id ? '1' : '0'; }); __doPostBack('', 'ShowTasks'); }
   function OpenTask(id) { window.open('DocumentTask.aspx?TaskType=' + TaskTypeCode() + '&TID=' + encodeURIComponent(id || ''), '_blank'); }
   function RefreshTasks() { __doPostBack('', 'LOADTASK##'); }
+  // the toolbar's and the row menu's items on the selected row (TaskMain.Page_Load reads TaskStatus##id##status##type ...)
+  function SelectedTask() { var r = document.querySelector('#GrdMain tr.dxgvFocusedRow[data-key]'); if (!r) return null; var s = r.querySelector('[data-field=STATUS]'), i = r.querySelector('[data-field=PRIORITYICON] img'); return { id: r.getAttribute('data-key'), status: s ? s.textContent.trim() : '', priority: i && /task_priority/.test(i.getAttribute('src')) ? 'H' : 'N' }; }
+  function TaskToolbar(name) {
+    var t = SelectedTask(), type = TaskTypeCode();
+    if (name == 'TIHome') window.location.href = 'Main.aspx';
+    else if (name == 'TINew') window.open('DocumentTask.aspx?TaskType=' + (type == 'TI' ? 'TO' : type) + '&TID=', '_blank');
+    else if (!t) return;
+    else if (name == 'TIEdit' || name == 'Edit') OpenTask(t.id);
+    else if (name == 'TIDelete' || name == 'Delete') __doPostBack('', 'DeleteTask##' + t.id + '##' + type);
+    else if (name == 'TIPriority') __doPostBack('', 'TaskPriority##' + t.id + '##' + t.priority + '##' + type);
+    else if (name == 'TIStatus') __doPostBack('', 'TaskStatus##' + t.id + '##' + t.status + '##' + type);
+    else if (name == 'TIFileTask') __doPostBack('', 'FileTask##' + t.id + '##' + t.status + '##' + type);
+  }
 </script></head>
 <body>
 <form id="form1" runat="server">
@@ -20,7 +33,7 @@
   <asp:HiddenField ID="HdnImportToFolderID" runat="server" />
   <dx:ASPxSplitter ID="Spliter" runat="server" />
   <asp:UpdatePanel ID="UPToolbar" runat="server" UpdateMode="Conditional" OnUnload="UPToolbar_Unload"><ContentTemplate>
-    <dx:ASPxMenu ID="ToolbarMain" runat="server"><Items>
+    <dx:ASPxMenu ID="ToolbarMain" runat="server" ClientSideEvents-ItemClick="function(s,e){ TaskToolbar(e.item.name); }"><Items>
       <dx:MenuItem Name="TIHome" Text="Explorer" NavigateUrl="Main.aspx" />
       <dx:MenuItem Name="TINew" Text="New task" NavigateUrl="javascript:OpenTask('');" />
       <dx:MenuItem Name="TIEdit" Text="Edit" />
@@ -52,7 +65,7 @@
       <SettingsBehavior AllowSelectSingleRowOnly="true" />
     </dx:ASPxGridView>
   </ContentTemplate></asp:UpdatePanel>
-  <dx:ASPxPopupMenu ID="ContextMenuTasks" runat="server"><Items><dx:MenuItem Name="Edit" Text="Edit" /><dx:MenuItem Name="Delete" Text="Delete" /></Items></dx:ASPxPopupMenu>
+  <dx:ASPxPopupMenu ID="ContextMenuTasks" runat="server" ClientSideEvents-ItemClick="function(s,e){ TaskToolbar(e.item.name); }"><Items><dx:MenuItem Name="Edit" Text="Edit" /><dx:MenuItem Name="Delete" Text="Delete" /></Items></dx:ASPxPopupMenu>
   <dx:ASPxPopupControl ID="GeneralWindow" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl1" runat="server" /></dx:ASPxPopupControl>
   <dx:ASPxPopupControl ID="WinDocBrowser" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
   <dx:ASPxPopupControl ID="WinMessage" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl9" runat="server" /></dx:ASPxPopupControl>
