@@ -2353,6 +2353,8 @@ namespace EvlaVia
                 {
                     foreach (System.Data.DataRow dr in ds.Tables["IMPORTFILES"].Rows)
                     {
+                        if (!ds.Tables.Contains(dr["FILEQUEUEID"].ToString()))
+                            continue;   // a file going where no profile is set has no properties to check
                         if (dr["FILEQUEUEID"].ToString() == GetSelectedFileQueueID())
                         {
                             System.Data.DataTable temp_dt = ((System.Data.DataSet)ViewState["DSFiles"]).Tables[dr["FILEQUEUEID"].ToString()];
@@ -3405,10 +3407,10 @@ namespace EvlaVia
                             ARRPARAMTYPE.Add(System.Data.SqlDbType.Char);
                             ARRPARAMSIZE.Add(10);
 
-                            System.Data.DataTable dt = GetFileProfileProperties(DR["FILEQUEUEID"].ToString());
+                            System.Data.DataTable dt = GetFileProfileProperties(DR["FILEQUEUEID"].ToString()) ?? new System.Data.DataTable();   // none: no profile where the file goes
 
                             ARRPARAMNAME.Add("PROFILEID");
-                            ARRPARAMVALS.Add(((System.Data.DataSet)ViewState["DSFiles"]).Tables[DR["FILEQUEUEID"].ToString()].Rows[0]["PROFILEID"].ToString());
+                            ARRPARAMVALS.Add(dt.Rows.Count > 0 ? (object)dt.Rows[0]["PROFILEID"].ToString() : DBNull.Value);
                             ARRPARAMDIRECTION.Add(1);
                             ARRPARAMTYPE.Add(System.Data.SqlDbType.Char);
                             ARRPARAMSIZE.Add(6);
@@ -3775,7 +3777,7 @@ namespace EvlaVia
                             }
 
                             DupFolder["FILEDESC"] = DR["FILEDESCRIPTION"].ToString();
-                            DupFolder["PROFILEID"] = ((System.Data.DataSet)ViewState["DSFiles"]).Tables[DR["FILEQUEUEID"].ToString()].Rows[0]["PROFILEID"].ToString();
+                            DupFolder["PROFILEID"] = ((System.Data.DataSet)ViewState["DSFiles"]).Tables.Contains(DR["FILEQUEUEID"].ToString()) ? ((System.Data.DataSet)ViewState["DSFiles"]).Tables[DR["FILEQUEUEID"].ToString()].Rows[0]["PROFILEID"].ToString() : "";
                             DupFolder["SECTIONID"] = DR["FILESECTION"].ToString();
                             DupFolder["NOTES"] = DR["NOTES"].ToString();
                             DupFolder["FLAGID"] = DR["FLAGID"].ToString();
