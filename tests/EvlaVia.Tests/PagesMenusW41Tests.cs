@@ -41,5 +41,32 @@ namespace EvlaVia.Tests
             LoginToExplorer();
             Assert.Matches("name=\"BtnSave\"[^>]*value=\"Send\"", Get("DocumentTask.aspx?TaskType=TO&TID=&FID=FD00000001"));
         }
+    
+
+        [Fact]
+        public void AFileIsImportedIntoACabinetWithoutAProfile()
+        {
+            LoginToExplorer();
+            string dropped = Upload("FileUpload.ashx", "minutes41.txt", "minutes");
+            const string url = "ImportFileEx.aspx?FDID=FD00000001";
+            string form = Post(url, Get(url), "__EVENTARGUMENT", "AttachFiles##" + dropped);
+            Assert.DoesNotContain("Object reference", Post(url, form, "__EVENTARGUMENT", "ValidateProfileProperties"));
+            Assert.Equal("FD00000001", Sql("SELECT FOLDERID FROM CONTAINER WHERE FILENAME = 'minutes41.txt'"));
+        }
+
+        [Fact]
+        public void APersonalTaskMarkedDoneAndFiledIsAmongTheFiledTasks()
+        {
+            LoginToExplorer();
+            const string page = "DocumentTask.aspx?TaskType=P&TID=";
+            Post(page, Get(page), "TxtTaskDetails", "Renew the lease", "DtDueDate", "2031-05-01 10:00", "RBPriority", "N", "BtnSave", "Save");
+            string id = (string)Sql("SELECT TASKID FROM TASK WHERE TASKTITLE = 'Renew the lease'");
+            string list = Get("TaskMain.aspx");
+            Assert.Contains("TaskToolbar(e.item.name)", list);
+            list = Post("TaskMain.aspx", list, "__EVENTARGUMENT", "TaskStatus##" + id + "##C##P");
+            list = Post("TaskMain.aspx", list, "__EVENTARGUMENT", "FileTask##" + id + "##D##P");
+            Assert.Equal("F", Sql("SELECT STATUS FROM TASK WHERE TASKID = '" + id + "'"));
+            Assert.Contains("Renew the lease", Post("TaskMain.aspx", list, "BtnSwitch", "Filed", "btnTaskIn$Checked", "0", "btnPersonal$Checked", "1"));
+        }
     }
 }
