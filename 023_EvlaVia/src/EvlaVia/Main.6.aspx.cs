@@ -701,9 +701,9 @@ namespace EvlaVia
                     }
                 }
 
-                // Draws a separator before the second item, the first flag after "Clear Status".
-                // This needs at least two items, or it throws into the catch.
-                mnu.Items[1].BeginGroup = true;
+                // Draws a separator before the second item, the first flag after "Clear Status" (when there is one).
+                if (mnu.Items.Count > 1)
+                    mnu.Items[1].BeginGroup = true;
                 uptMenuGrid.Update();
             }
             catch (Exception ex)

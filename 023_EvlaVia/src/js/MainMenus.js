@@ -39,6 +39,9 @@ function OnMainMenuItemClick(s, e) {
     case 'TIDelete': if (mnuNeed(it.id) && confirm('Delete ' + it.name + '?')) __doPostBack('', 'DeleteFileFolderList##' + it.id + '##' + it.grid); break;
     case 'TIRecycleBin': mnuOpen('RecycleBin.aspx', 'Recycle bin'); break;
     case 'TIEmailSender': mnuOpen('EmailSenderJobList.aspx', 'Email sender'); break;
+    case 'TIUsersGroups': mnuOpen('Users_Groups.aspx', 'Users and groups'); break;
+    case 'TINewStatus': mnuOpen('FlagEntry.aspx', 'New status'); break;
+    case 'TIOptions': mnuOpen('Option.aspx', 'Options'); break;   // its two-factor "Manage" opens TwoFAAuthApp
     case 'TIEforms': location.href = 'eForms/eFormHome.aspx'; break;
     case 'TITasks': location.href = 'TaskMain.aspx'; break;
     case 'Properties': if (mnuNeed(it.id)) mnuOpen('PropertyForm.aspx?FID=' + q(it.id), 'Properties'); break;
