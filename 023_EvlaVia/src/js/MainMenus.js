@@ -31,7 +31,7 @@ function OnMainMenuItemClick(s, e) {
     case 'TIRefresh': __doPostBack('', 'FillGrid_EXPLORERMODE##'); break;
     case 'TINewCabinet': mnuOpen('NewCabinet.aspx', 'New cabinet'); break;
     case 'TINewFolder': if (mnuNeed(fd, 'a cabinet or folder')) mnuOpen('NewFolder.aspx?PID=' + q(fd), 'New folder'); break;
-    case 'TINewRecord': if (mnuNeed(fd, 'a folder')) mnuOpen('RTNNewRecord.aspx?FDID=' + q(fd), 'New record'); break;
+    case 'TINewRecord': if (mnuNeed(fd, 'a folder')) mnuOpen('RTNNewRecord.aspx?FDID=' + q(fd) + '&CallFromRecord=1', 'New record'); break;
     case 'TIImport': case 'TIImportFile': if (mnuNeed(fd, 'a folder')) mnuOpen('ImportFileEx.aspx?FDID=' + q(fd), 'Import'); break;
     case 'TIUploadFile': if (mnuNeed(fd, 'a folder')) mnuOpen('UploadFile.aspx?FolderID=' + q(fd), 'Upload'); break;
     case 'TIScan': if (mnuNeed(fd, 'a folder')) mnuOpen('SylaLin.aspx?FDID=' + q(fd), 'Scanned files'); break;
