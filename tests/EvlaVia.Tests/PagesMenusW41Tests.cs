@@ -68,5 +68,27 @@ namespace EvlaVia.Tests
             Assert.Equal("F", Sql("SELECT STATUS FROM TASK WHERE TASKID = '" + id + "'"));
             Assert.Contains("Renew the lease", Post("TaskMain.aspx", list, "BtnSwitch", "Filed", "btnTaskIn$Checked", "0", "btnPersonal$Checked", "1"));
         }
+    
+
+        [Fact]
+        public void AStatusIsMadeFromTheAdminMenuAndOffered()
+        {
+            string main = LoginToExplorer();
+            Assert.Contains("data-item-name=\"TINewStatus\"", main);
+            Assert.DoesNotContain("Index was out of range", main);
+            Post("FlagEntry.aspx", Get("FlagEntry.aspx"), "__EVENTARGUMENT", "Save", "txtStatusName", "Reviewed41", "cmbFlag", "3");
+            object id = Sql("SELECT FLAGID FROM FLAGMASTER WHERE FLGNAME = 'Reviewed41'");
+            Assert.NotNull(id);
+            Assert.Contains("data-item-name=\"FLGDV##" + id + "##", Get("Main.aspx"));
+        }
+
+        [Fact]
+        public void ANewRecordFromTheToolbarIsSaved()
+        {
+            LoginToExplorer();
+            const string page = "RTNNewRecord.aspx?FDID=FD00000001&CallFromRecord=1";
+            Assert.Contains("parent.update_folder();", Post(page, Get(page), "__EVENTARGUMENT", "ValidateCustomFields", "txtName", "Lease 41", "txtVolume", "2"));
+            Assert.Equal("FD00000001", Sql("SELECT FOLDERID FROM CONTAINER WHERE FILENAME = 'Lease 41'"));
+        }
     }
 }
