@@ -90,5 +90,15 @@ namespace EvlaVia.Tests
             Assert.Contains("parent.update_folder();", Post(page, Get(page), "__EVENTARGUMENT", "ValidateCustomFields", "txtName", "Lease 41", "txtVolume", "2"));
             Assert.Equal("FD00000001", Sql("SELECT FOLDERID FROM CONTAINER WHERE FILENAME = 'Lease 41'"));
         }
+    
+
+        [Fact]
+        public void TheOptionsFromTheAdminMenuOpenWithTheTwoFactorManage()
+        {
+            Assert.Contains("data-item-name=\"TIOptions\"", LoginToExplorer());
+            string options = Get("Option.aspx");
+            Assert.DoesNotContain("Specified cast is not valid", options);
+            Assert.Contains("TwoFAAuthApp.aspx", options);
+        }
     }
 }

@@ -111,7 +111,7 @@ namespace EvlaVia
                     objDB.OpenConnection();
                     // Password changes are disabled for Active Directory accounts, whose passwords
                     // are not managed here.
-                    var isADUser = (bool)objDB.cmdExecuteScalar($"SELECT AUTHENTICATION FROM USERMASTER WHERE USERID='{clsAppSetting.ApplicationSetting.UserID}' AND DELFLAG='1'", false);
+                    var isADUser = Convert.ToBoolean(objDB.cmdExecuteScalar($"SELECT AUTHENTICATION FROM USERMASTER WHERE USERID='{clsAppSetting.ApplicationSetting.UserID}' AND DELFLAG='1'", false));
                     btnChangePassword.ClientEnabled = !isADUser;
 
                     // 2FA stuff
