@@ -7,6 +7,8 @@
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>Users and groups</title><link rel="stylesheet" href="css/site.css" /><script type="text/javascript">function HideProcessWindow() { }
   function Post(arg) { __doPostBack('', arg); }
+  // the user row chosen in the users' list (its USERID cell, its index for DELETE##<index>,1,<new owner>)
+  function FocusedUser() { var rows = Array.prototype.slice.call(document.querySelectorAll('#gvAllUsers tr[data-key]')), r = document.querySelector('#gvAllUsers tr.dxgvFocusedRow[data-key]'), c = r && r.querySelector('[data-field=USERID]'); return c ? { id: c.textContent.trim(), index: rows.indexOf(r) } : null; }
   // the licence checks' answers (UsersGroups.Page_Load registers them): the new user's page for its kind
   function AllowConCreate() { window.open('NewUser.aspx?ACTIONTYPE=1&UserType=ConcurrentUser', '_blank'); }
   function AllowConADCreate(r) { if (r == 'T') window.open('AddADUsers.aspx?UserType=ConcurrentUser&READONLYFORADD=F', '_blank'); }
@@ -16,8 +18,8 @@
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
   <dx:ASPxPopupControl ID="popupDeleteUser" runat="server" />
   <dx:ASPxComboBox ID="cmbUsers" runat="server" />
-  <dx:ASPxButton ID="btnConfirmDelete" runat="server" AutoPostBack="false" Text="Delete" />
-  <dx:ASPxButton ID="btnCancelDelete" runat="server" AutoPostBack="false" Text="Cancel" />
+  <dx:ASPxButton ID="btnConfirmDelete" runat="server" AutoPostBack="false" Text="Delete" ClientSideEvents-Click="function(){var u=FocusedUser(), c=document.querySelector('[name=cmbUsers]'); if (u) Post('DELETE##' + u.index + ',1,' + (c ? c.value : ''));}" />
+  <dx:ASPxButton ID="btnCancelDelete" runat="server" AutoPostBack="false" Text="Cancel" ClientSideEvents-Click="function(){var c=document.querySelector('[name=cmbUsers]'); if (c) c.selectedIndex=-1;}" />
   <dx:ASPxGridViewExporter ID="exporter" runat="server" />
   <asp:UpdatePanel ID="UpdateTab" runat="server" UpdateMode="Conditional" OnUnload="UpdateTab_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxPanel ID="pnlMenu" runat="server" />
@@ -34,8 +36,8 @@
   <dx:ASPxLabel ID="lblNormalUserCnt" runat="server" />
   <dx:ASPxLabel ID="lblNormalUserCntAns" runat="server" />
   <dx:ASPxButton ID="btnNew" runat="server" AutoPostBack="false" Text="New" />
-  <dx:ASPxButton ID="btnEdit" runat="server" AutoPostBack="false" Text="Edit" />
-  <dx:ASPxButton ID="btnDelete" runat="server" AutoPostBack="false" Text="Delete" />
+  <dx:ASPxButton ID="btnEdit" runat="server" AutoPostBack="false" Text="Edit" ClientSideEvents-Click="function(){var u=FocusedUser(); if (u) window.open('NewUser.aspx?ACTIONTYPE=2&UserType=NormalUser&USERID=' + encodeURIComponent(u.id), '_blank');}" />
+  <dx:ASPxButton ID="btnDelete" runat="server" AutoPostBack="false" Text="Delete" ClientSideEvents-Click="function(){var u=FocusedUser(), c=document.querySelector('[name=cmbUsers]'); if (u) if (confirm('Delete ' + u.id + '? Its documents go to the user chosen above.')) Post('DELETE##' + u.index + ',1,' + (c ? c.value : ''));}" />
   <dx:ASPxGridView ID="gvADUsers" runat="server" OnDataBinding="gvADUsers_DataBinding" />
   <dx:ASPxLabel ID="lblNormalADUserCnt" runat="server" />
   <dx:ASPxLabel ID="lblNormalADUserCntAns" runat="server" />
