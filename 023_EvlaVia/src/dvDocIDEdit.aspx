@@ -20,7 +20,7 @@ function ConfirmUpdate() {
   <dx:ASPxPanel ID="ASPxPanel1" runat="server"><dx:PanelContent runat="server">
     <uc:dvDocIdViewer ID="dvDocIdViewer" runat="server" />
   </dx:PanelContent></dx:ASPxPanel>
-  <dx:ASPxButton ID="btnOk" runat="server" Text="OK" AutoPostBack="false" ClientSideEvents-Click="function(){document.getElementById('pnlConfirm').style.display='block';}" />
+  <dx:ASPxButton ID="btnOk" runat="server" Text="OK" AutoPostBack="false" ClientSideEvents-Click="function(){document.getElementById('pnlConfirm').style.display='block'; if (window.confirmEditandDeleteToken) confirmEditandDeleteToken.Show();}" />
   <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(){window.close();}" />
   <asp:UpdatePanel ID="updateconfirm" runat="server" UpdateMode="Conditional"><ContentTemplate>
     <div id="pnlConfirm" style="display:none">

@@ -100,5 +100,17 @@ namespace EvlaVia.Tests
             Assert.DoesNotContain("Specified cast is not valid", options);
             Assert.Contains("TwoFAAuthApp.aspx", options);
         }
+    
+
+        [Fact]
+        public void ADocumentIdPatternIsSetFromItsParts()
+        {
+            LoginToExplorer();
+            const string page = "dvDocIDEdit.aspx?ffID=FD00000001&tokens=";
+            string form = Get(page);
+            Assert.Contains("Global counter", form);
+            Post(page, form, "__EVENTARGUMENT", "confirmupdate##<<Cabinet Name>>\u2660<<Counter:7>>");
+            Assert.Equal("<<CABNAME>><<COUNTER>>", Sql("SELECT DOCID FROM DOCIDSETTINGS WHERE CABINETID = 'FD00000001'"));
+        }
     }
 }

@@ -4,8 +4,17 @@
 <dx:ASPxRoundPanel ID="ASPxRoundPanel1" runat="server" />
 <dx:ASPxPanel ID="ASPxPanel1" runat="server" />
 <dx:PanelContent ID="PanelContent1" runat="server" />
-<dx:ASPxTokenBox ID="aspxDvDocIdtoken" runat="server" />
-<dx:ASPxComboBox ID="cmbDocId" runat="server" />
+<script type="text/javascript">
+  // a part chosen in the list is added to the pattern (the page's OK posts the parts; dvDocIDEdit reads <<Counter:n>>, <<Global counter:n>>)
+  function AddDocIdPart(part) {
+    var box = document.querySelector('[name$="aspxDvDocIdtoken"]'); if (!box || !part) return;
+    if (part == 'COUNTER' || part == 'GLOBAL') { var n = prompt('Start the counter at', '1'); if (!n || !/^\d+$/.test(n)) return; part = '<<' + (part == 'COUNTER' ? 'Counter' : 'Global counter') + ':' + n + '>>'; }
+    else if (part == 'TEXT') { part = prompt('Text', ''); if (!part) return; }
+    box.value = box.value ? box.value + ',' + part : part;
+  }
+</script>
+<div><dx:ASPxLabel ID="lblDocIdPattern" runat="server" Text="Document ID pattern" /> <dx:ASPxTokenBox ID="aspxDvDocIdtoken" runat="server" Width="400px" /></div>
+<div><dx:ASPxLabel ID="lblDocIdPart" runat="server" Text="Add a part" /> <dx:ASPxComboBox ID="cmbDocId" runat="server" ClientSideEvents-SelectedIndexChanged="function(){var l=document.querySelector('select[name$=cmbDocId]'), v=l.value; l.value=''; AddDocIdPart(v);}"><Items><dx:ListEditItem Text="" Value="" /><dx:ListEditItem Text="&lt;&lt;Cabinet Name&gt;&gt;" Value="&lt;&lt;Cabinet Name&gt;&gt;" /><dx:ListEditItem Text="&lt;&lt;First Level Folder&gt;&gt;" Value="&lt;&lt;First Level Folder&gt;&gt;" /><dx:ListEditItem Text="&lt;&lt;Parent Folder Name&gt;&gt;" Value="&lt;&lt;Parent Folder Name&gt;&gt;" /><dx:ListEditItem Text="Counter" Value="COUNTER" /><dx:ListEditItem Text="Global counter" Value="GLOBAL" /><dx:ListEditItem Text="Text" Value="TEXT" /></Items></dx:ASPxComboBox></div>
 <dx:ASPxHiddenField ID="ASPxHiddenField1" runat="server" />
 <dx:ASPxPopupControl ID="CounterPopup" runat="server" />
 <dx:ASPxLabel ID="counterLabel" runat="server" />
