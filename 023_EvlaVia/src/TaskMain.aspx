@@ -15,6 +15,15 @@
   function RefreshTasks() { __doPostBack('', 'LOADTASK##'); }
   // the toolbar's and the row menu's items on the selected row (TaskMain.Page_Load reads TaskStatus##id##status##type ...)
   function SelectedTask() { var r = document.querySelector('#GrdMain tr.dxgvFocusedRow[data-key]'); if (!r) return null; var s = r.querySelector('[data-field=STATUS]'), i = r.querySelector('[data-field=PRIORITYICON] img'); return { id: r.getAttribute('data-key'), status: s ? s.textContent.trim() : '', priority: i && /task_priority/.test(i.getAttribute('src')) ? 'H' : 'N' }; }
+  // the row menu (ContextMenuTasks): shown where a task's row is right-clicked, on that row
+  document.addEventListener('contextmenu', function (x) {
+    var row = x.target.closest('#GrdMain tr[data-key]'), m = document.getElementById('ContextMenuTasks'); if (!row || !m) return;
+    x.preventDefault();
+    document.querySelectorAll('#GrdMain tr[data-key]').forEach(function (r) { r.className = r.className.replace(/\s*dxgvFocusedRow/g, '') + (r == row ? ' dxgvFocusedRow' : ''); });
+    m.style.cssText = 'display:block;position:fixed;background:#fff;border:1px solid #888;z-index:900;left:' + x.clientX + 'px;top:' + x.clientY + 'px';
+  });
+  document.addEventListener('click', function (x) { var m = document.getElementById('ContextMenuTasks'); if (m && !x.target.closest('#ContextMenuTasks')) m.style.display = 'none'; });
+  document.addEventListener('DOMContentLoaded', function () { var m = document.getElementById('ContextMenuTasks'); if (m) m.style.display = 'none'; });
   function TaskToolbar(name) {
     var t = SelectedTask(), type = TaskTypeCode();
     if (name == 'TIHome') window.location.href = 'Main.aspx';
