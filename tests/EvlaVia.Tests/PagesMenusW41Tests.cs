@@ -112,5 +112,15 @@ namespace EvlaVia.Tests
             Post(page, form, "__EVENTARGUMENT", "confirmupdate##<<Cabinet Name>>\u2660<<Counter:7>>");
             Assert.Equal("<<CABNAME>><<COUNTER>>", Sql("SELECT DOCID FROM DOCIDSETTINGS WHERE CABINETID = 'FD00000001'"));
         }
+    
+
+        [Fact]
+        public void ADocumentIsAddedToTheFavouritesFromItsRowMenu()
+        {
+            string main = LoginToExplorer();
+            Assert.Contains("data-item-name=\"AddToFavourites\"", main);
+            Post("Main.aspx", main, "__EVENTARGUMENT", "ADDTOFAV##FL00000001");
+            Assert.Equal("1", Sql("SELECT COUNT(*) FROM MYWORKSPACEDOCS WHERE USERID = 'UR0001' AND FFID = 'FL00000001' AND EVENTCODE = 1").ToString());
+        }
     }
 }

@@ -56,6 +56,8 @@ function OnMainMenuItemClick(s, e) {
     case 'QuickEmail': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('QuickEmail.aspx?FFID=' + q(mnuRowID()) + '&FILENAME=' + q(mnuCell('NAME')) + '&Path=', 'E-mail'); break;
     case 'Notes': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('DocumentNotes.aspx?FFID=' + q(mnuRowID()), 'Notes'); break;
     case 'Task': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('DocumentTask.aspx?TaskType=TO&TID=&FID=' + q(mnuRowID()) + '&FNAME=' + q(mnuCell('NAME')), 'Task'); break;
+    case 'AddToFavourites': if (mnuNeed(it.id)) __doPostBack('', 'ADDTOFAV##' + it.id); break;
+    case 'RemoveFromFavourites': if (mnuNeed(it.id)) __doPostBack('', 'REMOVEFROMFAV##' + it.id); break;
     case 'Clear Status': if (mnuNeed(it.id)) __doPostBack('', 'ClearStatus##' + it.id); break;
     default:
       if (mnuWorkflowItem(e.item)) break;
