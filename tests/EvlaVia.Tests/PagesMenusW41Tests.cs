@@ -76,7 +76,9 @@ namespace EvlaVia.Tests
             string main = LoginToExplorer();
             Assert.Contains("data-item-name=\"TINewStatus\"", main);
             Assert.DoesNotContain("Index was out of range", main);
-            Post("FlagEntry.aspx", Get("FlagEntry.aspx"), "__EVENTARGUMENT", "Save", "txtStatusName", "Reviewed41", "cmbFlag", "3");
+            string entry = Get("FlagEntry.aspx");   // an icon no status has yet
+            string icon = System.Text.RegularExpressions.Regex.Match(entry, "name=\"cmbFlag\"[^>]*>\\s*<option[^>]*value=\"([^\"]+)\"").Groups[1].Value;
+            Post("FlagEntry.aspx", entry, "__EVENTARGUMENT", "Save", "txtStatusName", "Reviewed41", "cmbFlag", icon);
             object id = Sql("SELECT FLAGID FROM FLAGMASTER WHERE FLGNAME = 'Reviewed41'");
             Assert.NotNull(id);
             Assert.Contains("data-item-name=\"FLGDV##" + id + "##", Get("Main.aspx"));
