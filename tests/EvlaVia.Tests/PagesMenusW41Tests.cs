@@ -52,6 +52,9 @@ namespace EvlaVia.Tests
             string form = Post(url, Get(url), "__EVENTARGUMENT", "AttachFiles##" + dropped);
             Assert.DoesNotContain("Object reference", Post(url, form, "__EVENTARGUMENT", "ValidateProfileProperties"));
             Assert.Equal("FD00000001", Sql("SELECT FOLDERID FROM CONTAINER WHERE FILENAME = 'minutes41.txt'"));
+            // Import > Upload: the page offers a file field; the file posted to it is filed
+            Assert.Contains("type=\"file\"", Get("UploadFile.aspx?FolderID=FD00000001"));
+            Assert.StartsWith("FL", Upload("UploadFile.aspx?FolderID=FD00000001", "agenda41.txt", "agenda"));
         }
 
         [Fact]
