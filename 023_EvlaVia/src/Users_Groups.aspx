@@ -11,7 +11,8 @@
   function FocusedUser() { var rows = Array.prototype.slice.call(document.querySelectorAll('#gvAllUsers tr[data-key]')), r = document.querySelector('#gvAllUsers tr.dxgvFocusedRow[data-key]'), c = r && r.querySelector('[data-field=USERID]'); return c ? { id: c.textContent.trim(), index: rows.indexOf(r) } : null; }
   // the licence checks' answers (UsersGroups.Page_Load registers them): the new user's page for its kind
   function AllowConCreate() { window.open('NewUser.aspx?ACTIONTYPE=1&UserType=ConcurrentUser', '_blank'); }
-  function AllowConADCreate(r) { if (r == 'T') window.open('AddADUsers.aspx?UserType=ConcurrentUser&READONLYFORADD=F', '_blank'); }
+  function AllowCreate(r) { window.open('AddADUsers.aspx?UserType=NormalUser&READONLYFORADD=' + r, '_blank'); }
+  function AllowConADCreate(r) { window.open('AddADUsers.aspx?UserType=ConcurrentUser&READONLYFORADD=' + r, '_blank'); }
 </script></head>
 <body>
 <form id="form1" runat="server">
@@ -41,7 +42,7 @@
   <dx:ASPxGridView ID="gvADUsers" runat="server" OnDataBinding="gvADUsers_DataBinding" />
   <dx:ASPxLabel ID="lblNormalADUserCnt" runat="server" />
   <dx:ASPxLabel ID="lblNormalADUserCntAns" runat="server" />
-  <dx:ASPxButton ID="btnAdd" runat="server" AutoPostBack="false" Text="Add" />
+  <dx:ASPxButton ID="btnAdd" runat="server" AutoPostBack="false" Text="Add" ClientSideEvents-Click="function(){Post('VALIDATION');}" />
   <asp:UpdatePanel ID="UPListGroup" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxGridView ID="gvGroups" runat="server" OnDataBinding="gvGroups_DataBinding" />
   <dx:ASPxButton ID="btnGrpNew" runat="server" AutoPostBack="false" Text="GrpNew" />
