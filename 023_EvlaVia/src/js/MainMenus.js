@@ -31,7 +31,7 @@ function OnMainMenuItemClick(s, e) {
     case 'TIRefresh': __doPostBack('', 'FillGrid_EXPLORERMODE##'); break;
     case 'TINewCabinet': mnuOpen('NewCabinet.aspx', 'New cabinet'); break;
     case 'TINewFolder': if (mnuNeed(fd, 'a cabinet or folder')) mnuOpen('NewFolder.aspx?PID=' + q(fd), 'New folder'); break;
-    case 'TINewRecord': if (mnuNeed(fd, 'a folder')) mnuOpen('RTNNewRecord.aspx?FDID=' + q(fd), 'New record'); break;
+    case 'TINewRecord': if (mnuNeed(fd, 'a folder')) mnuOpen('RTNNewRecord.aspx?FDID=' + q(fd) + '&CallFromRecord=1', 'New record'); break;
     case 'TIImport': case 'TIImportFile': if (mnuNeed(fd, 'a folder')) mnuOpen('ImportFileEx.aspx?FDID=' + q(fd), 'Import'); break;
     case 'TIUploadFile': if (mnuNeed(fd, 'a folder')) mnuOpen('UploadFile.aspx?FolderID=' + q(fd), 'Upload'); break;
     case 'TIScan': if (mnuNeed(fd, 'a folder')) mnuOpen('SylaLin.aspx?FDID=' + q(fd), 'Scanned files'); break;
@@ -39,6 +39,9 @@ function OnMainMenuItemClick(s, e) {
     case 'TIDelete': if (mnuNeed(it.id) && confirm('Delete ' + it.name + '?')) __doPostBack('', 'DeleteFileFolderList##' + it.id + '##' + it.grid); break;
     case 'TIRecycleBin': mnuOpen('RecycleBin.aspx', 'Recycle bin'); break;
     case 'TIEmailSender': mnuOpen('EmailSenderJobList.aspx', 'Email sender'); break;
+    case 'TIUsersGroups': mnuOpen('Users_Groups.aspx', 'Users and groups'); break;
+    case 'TINewStatus': mnuOpen('FlagEntry.aspx', 'New status'); break;
+    case 'TIOptions': mnuOpen('Option.aspx', 'Options'); break;   // its two-factor "Manage" opens TwoFAAuthApp
     case 'TIEforms': location.href = 'eForms/eFormHome.aspx'; break;
     case 'TITasks': location.href = 'TaskMain.aspx'; break;
     case 'Properties': if (mnuNeed(it.id)) mnuOpen('PropertyForm.aspx?FID=' + q(it.id), 'Properties'); break;
@@ -55,6 +58,8 @@ function OnMainMenuItemClick(s, e) {
     case 'QuickEmail': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('QuickEmail.aspx?FFID=' + q(mnuRowID()) + '&FILENAME=' + q(mnuCell('NAME')) + '&Path=', 'E-mail'); break;
     case 'Notes': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('DocumentNotes.aspx?FFID=' + q(mnuRowID()), 'Notes'); break;
     case 'Task': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('DocumentTask.aspx?TaskType=TO&TID=&FID=' + q(mnuRowID()) + '&FNAME=' + q(mnuCell('NAME')), 'Task'); break;
+    case 'AddToFavourites': if (mnuNeed(it.id)) __doPostBack('', 'ADDTOFAV##' + it.id); break;
+    case 'RemoveFromFavourites': if (mnuNeed(it.id)) __doPostBack('', 'REMOVEFROMFAV##' + it.id); break;
     case 'Clear Status': if (mnuNeed(it.id)) __doPostBack('', 'ClearStatus##' + it.id); break;
     default:
       if (mnuWorkflowItem(e.item)) break;
