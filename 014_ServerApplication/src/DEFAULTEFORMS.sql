@@ -5,13 +5,14 @@ USE [DVSB]
 GO
 -- ==== The other default rows of a new database ====
 
--- 014: the administrator and the administrators group (frmLogin admits members of GR0001 only); setup sets the
+-- 014: the administrator (with the full name the workflow pages show) and the administrators group (frmLogin admits
+-- members of GR0001 only); setup sets the
 -- password afterwards (UPDATE USERMASTER SET PASSWARD=@PASSWARD WHERE USERID='UR0001').
 INSERT INTO GROUPMASTER (GROUPID, GROUPNAME) VALUES ('GR0001', 'Administrators')
 
 GO
-INSERT INTO USERMASTER (USERID, USERNAME, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN)
-VALUES ('UR0001', 'ADMIN', '1', 1, 0, 0, 0)
+INSERT INTO USERMASTER (USERID, USERNAME, FULLNAME, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN)
+VALUES ('UR0001', 'ADMIN', 'Administrator', '1', 1, 0, 0, 0)
 
 GO
 INSERT INTO USERGROUP (GROUPID, USERID) VALUES ('GR0001', 'UR0001')

@@ -11,8 +11,8 @@
       <tr><td><dx:ASPxCheckBox ID="chkDate" runat="server" Text="Date" AutoPostBack="true" OnCheckedChanged="chkDate_CheckedChanged" /></td>
           <td><dx:ASPxLabel ID="lblfromdate" runat="server" Text="From" /> <dx:ASPxDateEdit ID="dtFromDate" runat="server" />
               <dx:ASPxLabel ID="lbltodate" runat="server" Text="To" /> <dx:ASPxDateEdit ID="dtToDate" runat="server" /></td></tr>
-      <tr><td><dx:ASPxLabel ID="lblUserName" runat="server" Text="User" /></td><td><dx:ASPxDropDownEdit ID="chkUser" runat="server" /></td></tr>
-      <tr><td><dx:ASPxLabel ID="lblEvent" runat="server" Text="Event" /></td><td><dx:ASPxDropDownEdit ID="chklstEvent" runat="server" /></td></tr>
+      <tr><td><dx:ASPxLabel ID="lblUserName" runat="server" Text="User" /></td><td><dx:ASPxDropDownEdit ID="chkUser" runat="server"><DropDownWindowTemplate><dx:ASPxListBox ID="lstUser" runat="server" SelectionMode="CheckColumn" /></DropDownWindowTemplate></dx:ASPxDropDownEdit></td></tr>
+      <tr><td><dx:ASPxLabel ID="lblEvent" runat="server" Text="Event" /></td><td><dx:ASPxDropDownEdit ID="chklstEvent" runat="server"><DropDownWindowTemplate><dx:ASPxListBox ID="lstEvennt" runat="server" SelectionMode="CheckColumn" /></DropDownWindowTemplate></dx:ASPxDropDownEdit></td></tr>
       <tr><td><dx:ASPxLabel ID="lblLocation" runat="server" Text="Location" /></td><td><dx:ASPxButtonEdit ID="btnLocation" runat="server" /></td></tr>
     </table>
     <asp:HiddenField ID="HDNMODE" runat="server" /><asp:HiddenField ID="HDNFFID" runat="server" />

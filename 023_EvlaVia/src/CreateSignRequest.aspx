@@ -11,6 +11,12 @@
 <head runat="server"><title>Signature request</title><link rel="stylesheet" href="css/site.css" />
 <script type="text/javascript">
   function ShowAlertError(text) { alert(text); }
+  // Add: a recipient (name, e-mail) posted to the grid as a new row (GRDRecep_RowValidating/RowInserting check and add it)
+  function AddRecipient() {
+    var n = prompt('Recipient\'s name:'); if (!n) return;
+    var m = prompt('Recipient\'s e-mail address:'); if (!m) return;
+    __doPostBack('GRDRecep', 'INSERTROW|RecptName=' + encodeURIComponent(n) + '&RecptEmail=' + encodeURIComponent(m));
+  }
   function CloseRequestWindow() { if (parent && parent !== window && parent.CloseSignRequestWindow) parent.CloseSignRequestWindow(); }
 </script></head>
 <body>
@@ -30,7 +36,7 @@
           <dx:ASPxCheckBox ID="chkPswd" runat="server" Text="Require password" /> <dx:ASPxTextBox ID="txtPassword" runat="server" Password="true" OnPreRender="txtPassword_PreRender" /><br />
           <dx:ASPxCheckBox ID="chkExpiry" runat="server" Text="Expires on" /> <dx:ASPxDateEdit ID="DTExpiry" runat="server" /></td></tr>
         <tr id="tr6" runat="server"><td><dx:ASPxLabel ID="ASPxLabel3" runat="server" Text="Recipients" /></td>
-          <td><dx:ASPxButton ID="btnadd" runat="server" Text="Add" AutoPostBack="false" />
+          <td><dx:ASPxButton ID="btnadd" runat="server" Text="Add" AutoPostBack="false" ClientSideEvents-Click="function(){AddRecipient();}" />
               <dx:ASPxButton ID="btndelete" runat="server" Text="Delete" AutoPostBack="false" />
               <dx:ASPxButton ID="btnup" runat="server" Text="Up" AutoPostBack="false" />
               <dx:ASPxButton ID="btndown" runat="server" Text="Down" AutoPostBack="false" />

@@ -5,7 +5,12 @@
      "GETUSERID" (change password) and the boxes their change events (NewUser.Page_Load). --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
-<head runat="server"><title>User</title><link rel="stylesheet" href="css/site.css" /><script type="text/javascript">function HideProcessWindow() { }</script></head>
+<head runat="server"><title>User</title><link rel="stylesheet" href="css/site.css" /><script type="text/javascript">function HideProcessWindow() { }
+  // after a save: the users list of the page around (Users_Groups) filled again for the user type
+  function AllowRefresh(type) { if (parent.__doPostBack) parent.__doPostBack('', 'REFRESH_NEWUSER##' + type); }
+  // Change (btnChangePswd, "GETUSERID"): the user's new password on Change_Password, closed by its ClosePassword
+  function OpenChangePswd(uid) { GeneralWindowChangePWd.SetContentUrl('Change_Password.aspx?USERID=' + encodeURIComponent(uid)); GeneralWindowChangePWd.Show(); }
+  function ClosePassword(r) { GeneralWindowChangePWd.Hide(); }</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
@@ -51,7 +56,7 @@
        <dx:ASPxButton ID="btnSave" runat="server" Text="Save" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('','SAVE');}" />
        <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(){parent._GeneralWindow.Hide();}" /></p>
   </ContentTemplate></asp:UpdatePanel>
-  <dx:ASPxPopupControl ID="GeneralWindowChangePWd" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl3" runat="server" /></dx:ASPxPopupControl>
+  <dx:ASPxPopupControl ID="GeneralWindowChangePWd" runat="server" HeaderText="Change password" Width="500" Height="320"><dx:PopupControlContentControl ID="PopupControlContentControl3" runat="server" /></dx:ASPxPopupControl>
   <dx:ASPxPopupControl ID="WinMessage" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl9" runat="server" /></dx:ASPxPopupControl>
 </form>
 </body>

@@ -5,7 +5,14 @@
      "FILLGROUPS", "FILLEXTUSERS", ...; UsersGroups.Page_Load). New/Edit open NewUser.aspx and NewGroup.aspx. --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
-<head runat="server"><title>Users and groups</title><link rel="stylesheet" href="css/site.css" /><script type="text/javascript">function HideProcessWindow() { }</script></head>
+<head runat="server"><title>Users and groups</title><link rel="stylesheet" href="css/site.css" /><script type="text/javascript">function HideProcessWindow() { }
+  // New/Edit open NewUser.aspx (ACTIONTYPE 1 new, 2 edit; UserType; USERID) and NewGroup.aspx (ACTIONTYPE, GROUPID) in GeneralWindow
+  function ugKey(grid, field) { var r = document.querySelector('#' + grid + ' tr.dxgvFocusedRow td[data-field="' + field + '"]'); return r ? r.textContent : ''; }
+  function ugOpen(url, header) { _GeneralWindow.SetHeaderText(header); _GeneralWindow.SetContentUrl(url); _GeneralWindow.Show(); }
+  function ugUser(mode, type, grid) { var id = mode == 2 ? ugKey(grid, 'USERID') : ''; if (mode == 2 && !id) { alert('Select a user.'); return; } ugOpen('NewUser.aspx?ACTIONTYPE=' + mode + '&UserType=' + type + '&USERID=' + id, 'User'); }
+  function ugGroup(mode) { var id = mode == 2 ? ugKey('gvGroups', 'GROUPID') : ''; if (mode == 2 && !id) { alert('Select a group.'); return; } ugOpen('NewGroup.aspx?ACTIONTYPE=' + mode + '&GROUPID=' + id, 'Group'); }
+  function RefreshGrid_Group() { __doPostBack('', 'FILLGROUPS'); }
+</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
@@ -16,6 +23,7 @@
   <dx:ASPxGridViewExporter ID="exporter" runat="server" />
   <asp:UpdatePanel ID="UpdateTab" runat="server" UpdateMode="Conditional" OnUnload="UpdateTab_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxPanel ID="pnlMenu" runat="server" />
+  <p><a href="#" onclick="__doPostBack('', 'TabAllUsers'); return false;">Users</a> | <a href="#" onclick="__doPostBack('', 'FILLGROUPS'); return false;">Groups</a></p>
   <dx:ASPxListBox ID="lstUG" runat="server" />
   <dx:ASPxPanel ID="pnlTitle" runat="server" />
   <dx:ASPxImage ID="imgTitle" runat="server" />
@@ -28,8 +36,8 @@
   <dx:ASPxGridView ID="gvAllUsers" runat="server" OnDataBinding="gvAllUsers_DataBinding" OnHtmlRowPrepared="gvAllUsers_HtmlRowPrepared" />
   <dx:ASPxLabel ID="lblNormalUserCnt" runat="server" />
   <dx:ASPxLabel ID="lblNormalUserCntAns" runat="server" />
-  <dx:ASPxButton ID="btnNew" runat="server" AutoPostBack="false" Text="New" />
-  <dx:ASPxButton ID="btnEdit" runat="server" AutoPostBack="false" Text="Edit" />
+  <dx:ASPxButton ID="btnNew" runat="server" AutoPostBack="false" ClientSideEvents-Click="function(){ugUser(1, 'NormalUser', 'gvAllUsers');}" Text="New" />
+  <dx:ASPxButton ID="btnEdit" runat="server" AutoPostBack="false" ClientSideEvents-Click="function(){ugUser(2, 'NormalUser', 'gvAllUsers');}" Text="Edit" />
   <dx:ASPxButton ID="btnDelete" runat="server" AutoPostBack="false" Text="Delete" />
   <dx:ASPxGridView ID="gvADUsers" runat="server" OnDataBinding="gvADUsers_DataBinding" />
   <dx:ASPxLabel ID="lblNormalADUserCnt" runat="server" />
@@ -37,8 +45,8 @@
   <dx:ASPxButton ID="btnAdd" runat="server" AutoPostBack="false" Text="Add" />
   <asp:UpdatePanel ID="UPListGroup" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxGridView ID="gvGroups" runat="server" OnDataBinding="gvGroups_DataBinding" />
-  <dx:ASPxButton ID="btnGrpNew" runat="server" AutoPostBack="false" Text="GrpNew" />
-  <dx:ASPxButton ID="btnGrpEdit" runat="server" AutoPostBack="false" Text="GrpEdit" />
+  <dx:ASPxButton ID="btnGrpNew" runat="server" AutoPostBack="false" ClientSideEvents-Click="function(){ugGroup(1);}" Text="GrpNew" />
+  <dx:ASPxButton ID="btnGrpEdit" runat="server" AutoPostBack="false" ClientSideEvents-Click="function(){ugGroup(2);}" Text="GrpEdit" />
   <dx:ASPxButton ID="btnGrpDelete" runat="server" AutoPostBack="false" Text="GrpDelete" />
   <asp:UpdatePanel ID="UPExtUsers" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxGridView ID="gvExtUser" runat="server" OnDataBinding="gvExtUser_DataBinding" />
@@ -52,8 +60,8 @@
   <dx:ASPxGridView ID="gvConUsers" runat="server" OnDataBinding="gvConUsers_DataBinding" />
   <dx:ASPxLabel ID="lblConcUserCnt" runat="server" />
   <dx:ASPxLabel ID="lblConcUserCntAns" runat="server" />
-  <dx:ASPxButton ID="btnConNew" runat="server" AutoPostBack="false" Text="ConNew" />
-  <dx:ASPxButton ID="btnConEdit" runat="server" AutoPostBack="false" Text="ConEdit" />
+  <dx:ASPxButton ID="btnConNew" runat="server" AutoPostBack="false" ClientSideEvents-Click="function(){ugUser(1, 'ConcurrentUser', 'gvConUsers');}" Text="ConNew" />
+  <dx:ASPxButton ID="btnConEdit" runat="server" AutoPostBack="false" ClientSideEvents-Click="function(){ugUser(2, 'ConcurrentUser', 'gvConUsers');}" Text="ConEdit" />
   <dx:ASPxButton ID="btnConcDelete" runat="server" AutoPostBack="false" Text="ConcDelete" />
   <dx:ASPxGridView ID="gvConADUsers" runat="server" OnDataBinding="gvConADUsers_DataBinding" />
   <dx:ASPxLabel ID="lblConcADUserCnt" runat="server" />
@@ -86,7 +94,7 @@
   <dx:ASPxLabel ID="ASPxLabel2" runat="server" />
   <dx:ASPxComboBox ID="cmbUser" runat="server" />
   <dx:ASPxButton ID="btnResetUserTwoFA" runat="server" AutoPostBack="false" Text="ResetUserTwoFA" />
-  <dx:ASPxPopupControl ID="GeneralWindow" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl4" runat="server" /></dx:ASPxPopupControl>
+  <dx:ASPxPopupControl ID="GeneralWindow" runat="server" ClientInstanceName="_GeneralWindow" Width="900" Height="640"><dx:PopupControlContentControl ID="PopupControlContentControl4" runat="server" /></dx:ASPxPopupControl>
   <dx:ASPxPopupControl ID="WinMessage" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl9" runat="server" /></dx:ASPxPopupControl>
 </form>
 </body>

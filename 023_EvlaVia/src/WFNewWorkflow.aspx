@@ -77,7 +77,7 @@
   <dx:ASPxCheckBox ID="chkAllowEditWatchers" runat="server" Text="Initiator may change the watchers" />
   <dx:ASPxLabel ID="ASPxLabel11" runat="server" Text="Available profiles" />
   <asp:UpdatePanel ID="upProfile" runat="server" UpdateMode="Conditional" OnUnload="UP_Unload"><ContentTemplate>
-    <dx:ASPxDropDownEdit ID="chkProfile" runat="server" /> <dx:ASPxCheckBoxList ID="lstProfile" runat="server" />
+    <dx:ASPxDropDownEdit ID="chkProfile" runat="server"><DropDownWindowTemplate><dx:ASPxCheckBoxList ID="lstProfile" runat="server" /></DropDownWindowTemplate></dx:ASPxDropDownEdit>
   </ContentTemplate></asp:UpdatePanel>
   <dx:ASPxCheckBox ID="chkHideDocument" runat="server" Text="Hide the documents from non-participants" />
   <dx:ASPxLabel ID="ASPxLabel13" runat="server" Text="On start" /> <uc:WFActions ID="dvTransInitialAction" runat="server" />

@@ -427,6 +427,7 @@ namespace DevExpress.Web
         {
             var posted = postCollection.GetValues(postDataKey) ?? new string[0];
             bool changed = false;
+            TakeKept();
             foreach (var i in Items) { bool s = posted.Contains(Convert.ToString(i.Value)); changed |= s != i.Selected; i.Selected = s; }
             return changed;
         }

@@ -337,7 +337,7 @@ namespace EvlaVia
 
                 if (intSaveMode == 2)
                 {
-                    cmbAuth.SelectedIndex = Convert.ToBoolean(dsuser.Tables[1].Rows[0]["AUTHENTICATION"].ToString()) == true ? 1 : 0;
+                    cmbAuth.SelectedIndex = Convert.ToBoolean(dsuser.Tables[1].Rows[0]["AUTHENTICATION"]) == true ? 1 : 0;
 
                     if (cmbAuth.SelectedIndex == 0)
                     {

@@ -12,7 +12,7 @@
   <p>Style <textarea id="idThemeData" rows="4" cols="60"></textarea></p>
   <p><input type="button" id="idSaveTheme" value="Save" onclick="SaveTheme()" />
     <input type="button" id="idDupThemes" value="Copy" onclick="__doPostBack('', 'CREATEDUPLICATETHEME')" />
-    <input type="button" id="idDelThemes" value="Delete" onclick="__doPostBack('', 'DELETETHEME')" /></p>
+    <input type="button" id="idDelThemes" value="Delete" onclick="if (confirm('Delete the theme chosen?')) __doPostBack('', 'DELETETHEME')" /></p>
   <p id="idMessage" class="message"></p>
   <script type="text/javascript">
     function SaveTheme() {

@@ -100,7 +100,7 @@ namespace e_Forms
                             {
                                 string _eformID = GalbeRio.ModMain.EncryptString(eformID.ToString(), "1m22vvv5");
                                 _eformID = HttpUtility.UrlEncode(_eformID);
-                                Response.Redirect(String.Format("Designer.aspx?eid={0}", _eformID), false);
+                                Response.Redirect(String.Format("WebForm2.aspx?eid={0}", _eformID), false);   // the designer (WebForm2)
                             }
                             else
                                 ScriptManager.RegisterStartupScript(this, typeof(Page), "Alert", "showValidationMessage('" + Resources.eFormResources.A15 + "')", true);
@@ -178,7 +178,7 @@ namespace e_Forms
                             if (eForms.VerifyUser(3, eformID, EvlaVia.clsAppSetting.ApplicationSetting.UserID) && EvlaVia.clsAppSetting.ApplicationSetting.getCREATEFORMright)
                             {
                                 CreateCopy(eformID);
-                                Response.Redirect("Forms.aspx", false);
+                                Response.Redirect("eFormHome.aspx", false);   // the forms list
                             }
                             else
                                 ScriptManager.RegisterStartupScript(this, typeof(Page), "Alert", "showValidationMessage('" + Resources.eFormResources.A27 + "')", true);
@@ -206,7 +206,7 @@ namespace e_Forms
                         else
                         {
                             DeleteEFormData(eformID);
-                            Response.Redirect("Forms.aspx", false);
+                            Response.Redirect("eFormHome.aspx", false);   // the forms list
                         }
                         BindEFormList();
                     }
@@ -460,7 +460,7 @@ namespace e_Forms
 
                 string _eformID = GalbeRio.ModMain.EncryptString(retVal[0].ToString(), "1m22vvv5");
                 _eformID = HttpUtility.UrlEncode(_eformID);
-                Response.Redirect(String.Format("Designer.aspx?eid={0}", _eformID), false);
+                Response.Redirect(String.Format("WebForm2.aspx?eid={0}", _eformID), false);   // the designer (WebForm2)
             }
             catch (Exception ex)
             {

@@ -39,6 +39,9 @@ function OnMainMenuItemClick(s, e) {
     case 'TIDelete': if (mnuNeed(it.id) && confirm('Delete ' + it.name + '?')) __doPostBack('', 'DeleteFileFolderList##' + it.id + '##' + it.grid); break;
     case 'TIRecycleBin': mnuOpen('RecycleBin.aspx', 'Recycle bin'); break;
     case 'TIEmailSender': mnuOpen('EmailSenderJobList.aspx', 'Email sender'); break;
+    case 'TIUsersGroups': mnuOpen('Users_Groups.aspx', 'Users and groups'); break;
+    case 'TIAuditTrail': mnuOpen('AuditTrail.aspx?FID=&Mode=1', 'Audit trail'); break;
+    case 'TIWorkflows': mnuOpen('WFList.aspx', 'Workflows'); break;
     case 'TIEforms': location.href = 'eForms/eFormHome.aspx'; break;
     case 'TITasks': location.href = 'TaskMain.aspx'; break;
     case 'Properties': if (mnuNeed(it.id)) mnuOpen('PropertyForm.aspx?FID=' + q(it.id), 'Properties'); break;
@@ -53,6 +56,12 @@ function OnMainMenuItemClick(s, e) {
     case 'QuickEmail': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('QuickEmail.aspx?FFID=' + q(mnuRowID()) + '&FILENAME=' + q(mnuCell('NAME')) + '&Path=', 'E-mail'); break;
     case 'Notes': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('DocumentNotes.aspx?FFID=' + q(mnuRowID()), 'Notes'); break;
     case 'Task': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('DocumentTask.aspx?TaskType=TO&TID=&FID=' + q(mnuRowID()) + '&FNAME=' + q(mnuCell('NAME')), 'Task'); break;
+    // links of the grid's item (else the tree's folder): shared link, public link (SHARELINK), signature request; a
+    // request link uploads into the tree's folder; the pages close through the functions below
+    case 'TINEWSL': it = mnuItem(); if (mnuNeed(it.id)) mnuOpen('CreateSharedLink.aspx?MODE=N&FFID=' + q(it.id), 'Shared link'); break;
+    case 'PublicLink': if (mnuNeed(it.id)) mnuOpen('SharedLinkConfig.aspx?MODE=N&FFID=' + q(it.id) + '&TOKENID=&NAMEPATH=' + q(it.name), 'Public link'); break;
+    case 'TINEWRL': if (mnuNeed(fd, 'a folder')) mnuOpen('createreqlink.aspx?MODE=N&LOC=' + q(fd), 'Request link'); break;
+    case 'TINEWSR': if (mnuNeed(mnuRowID(), 'a PDF file')) mnuOpen('CreateSignRequest.aspx?MODE=N&LOC=' + q(mnuRowID()), 'Signature request'); break;
     case 'Clear Status': if (mnuNeed(it.id)) __doPostBack('', 'ClearStatus##' + it.id); break;
     default:
       if (mnuWorkflowItem(e.item)) break;
@@ -104,6 +113,10 @@ function UpdatemainSearch(what) { HideGeneralWindow(); __doPostBack('', what); }
 // a status that keeps a version (Main's FLGDV post-back) asks for the version's note: VersionNote reads the status and file
 // from the session
 function OpenVersionNotes() { if (document.readyState == 'loading') document.addEventListener('DOMContentLoaded', OpenVersionNotes); else mnuOpen('VersionNote.aspx', 'Version notes'); }
+function CloseSharedWindow() { HideGeneralWindow(); }
+function CloseRequestWindow() { HideGeneralWindow(); }
+function CloseSignRequestWindow() { HideGeneralWindow(); }
+function closePublicLink() { HideGeneralWindow(); }
 function ShowSaveSearch() { mnuOpen('SaveSearch.aspx', 'Save search'); }
 
 // The grid row's "Workflow" submenu (Main's GenerateWorkMenu): built by the server for the right-clicked document
