@@ -33,6 +33,8 @@ if ! listening 3831; then
 fi
 
 # the site: markup, settings, themes and images beside the compiled assemblies in bin/
+# a Web.config already deployed keeps the settings 017 (the site's manager) wrote into it across a restart
+kept=""; [ -f "$site/Web.config" ] && kept="$(mktemp)" && cp "$site/Web.config" "$kept"
 rm -rf "$site" "$site-nginx" && mkdir -p "$site/bin" "$site/Upload" "$site/Temp" "$site/EmailImages"
 cp "$src"/bin/Debug/net48/*.dll "$site/bin/"
 cp "$src"/*.aspx "$src"/*.ashx "$src"/*.svc "$src/Global.asax" "$src/Web.config" "$site/"
@@ -41,6 +43,8 @@ mkdir -p "$site/eForms" && cp "$src"/eForms/* "$site/eForms/"   # the e-form pag
 mkdir -p "$site/SignRequest" && cp "$src"/SignRequest/*.aspx "$src"/SignRequest/*.html "$site/SignRequest/"   # Sign.html: the signing pad
 mkdir -p "$site/web_Digi_Sign" && cp "$src"/web_Digi_Sign/*.aspx "$site/web_Digi_Sign/"
 cp -r "$src/App_Themes" "$src/images" "$src/css" "$src/js" "$site/"
+# the installer's part: it records that it made the site (InstallbyUs, read by 017's service grid)
+if [ -n "$kept" ]; then mv "$kept" "$site/Web.config"; else sed -i 's|<appSettings>|<appSettings>\n    <add key="InstallbyUs" value="True" />|' "$site/Web.config"; fi
 sed -i "s/Data Source=127.0.0.1,[0-9]*;/Data Source=127.0.0.1,${SQLSTANDIN_PORT:-14333};/; s/Initial Catalog=DVSB;/Initial Catalog=${DVSB_DB:-DVSB};/" "$site/Web.config"
 # the DVSBSA password (scripts/sqlserver.sh's DVSB_SAPWD) as 017's installer writes it: encrypted through GalbeRio
 pw="$(cd "$root/004_GalbeRio/src/bin/Debug/net48" && DVSB_SAPWD="${DVSB_SAPWD:-standin}" csharp -r:GalbeRio.dll -e 'System.Console.Write(GalbeRio.ModMain.EncryptString(System.Environment.GetEnvironmentVariable("DVSB_SAPWD"), "1m22vvv5"))')"

@@ -108,6 +108,7 @@ namespace WebManager
                         lblSite.Text = strWebsiteName;
                         lblSiteLocation.Text = strLocation;
                         getWebsiteBindingInfo(Program.WebSiteName);
+                        IISConfiguration();
                         break;
 
                     case "IMAGES":

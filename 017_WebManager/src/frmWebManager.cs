@@ -338,6 +338,8 @@ namespace WebManager
                 lblSiteLocation.Text = strLocation;
 
                 getWebsiteBindingInfo(Program.WebSiteName);
+                // the application pool's and the site's rows of the service grid (Start/Stop/Restart)
+                IISConfiguration();
 
                 // "-1" from the WEBHOST query means no host is stored. In that case only lblSite
                 // is cleared and txtSiteURL keeps its current text.

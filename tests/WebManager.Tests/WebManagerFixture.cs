@@ -74,7 +74,7 @@ namespace WebManager.Tests
             using (var c = new SqlConnection(ConnectionString)) { c.Open(); return new SqlCommand(sql, c).ExecuteScalar(); }
         }
 
-        void Run(string command)
+        public void Run(string command)
         {
             var psi = new ProcessStartInfo("bash", "\"" + Path.Combine(root, "scripts", "website.sh") + "\" " + command) { UseShellExecute = false, RedirectStandardOutput = true, RedirectStandardError = true };
             psi.EnvironmentVariables["EVLAVIA_PORT"] = SitePort.ToString();
