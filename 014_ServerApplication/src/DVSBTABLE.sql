@@ -762,10 +762,14 @@ CREATE TABLE AUDITEVENT (
     REMARKS NVARCHAR(MAX) NULL
 )
 GO
+-- The permanent-deletion trail: what was deleted for good, its name and name path, by whom (the audit trail's
+-- deleted items: FILENAME, FILEPATH and EVENT, 17 a permanent deletion, as 023's AuditTrail reads them).
 CREATE TABLE PERMANENTDELTRAIL (
     FILEID VARCHAR(10) NULL,
-    FILEFOLDERNAME NVARCHAR(255) NULL,
+    FILENAME NVARCHAR(255) NULL,
+    FILEPATH NVARCHAR(MAX) NULL,
     USERID CHAR(6) NULL,
+    EVENT INT NULL DEFAULT 17,
     EVENTTIME DATETIME NULL DEFAULT GETDATE(),
     REMARKS NVARCHAR(MAX) NULL
 )

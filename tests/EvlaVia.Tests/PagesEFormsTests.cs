@@ -30,7 +30,7 @@ namespace EvlaVia.Tests
             Assert.NotEqual("", category);
             HttpResponseMessage made = Send("eForms/eFormHome.aspx", home, "__EVENTARGUMENT", "NAMEDESC\u2660Leave request\u2660Days off", Cat, category);
             // on to the designer with the form's id encrypted; the designer's page (WebForm2) reads it back
-            string eid = Regex.Match(made.Headers.Location.OriginalString, "/eForms/Designer.aspx\\?eid=(.+)$").Groups[1].Value;
+            string eid = Regex.Match(made.Headers.Location.OriginalString, "/eForms/WebForm2.aspx\\?eid=(.+)$").Groups[1].Value;
             string id = (string)Sql("SELECT EFORMID FROM WEBEFORM_MASTER WHERE NAME = 'Leave request'");
             Assert.Matches("^WE\\d{8}$", id);
             Assert.DoesNotContain(id, eid);
@@ -112,7 +112,7 @@ namespace EvlaVia.Tests
             Sql("UPDATE WEBEFORM_MASTER SET EDITORLIST = 'UR0024,' WHERE EFORMID = 'WE00000242'");
             home = Get("eForms/eFormHome.aspx");
             Assert.Contains("data-key=\"WE00000242\"", home);
-            Assert.Contains("Forms.aspx", Send("eForms/eFormHome.aspx", home, "__EVENTARGUMENT", "Delete##WE00000242").Headers.Location.OriginalString);
+            Assert.Contains("eFormHome.aspx", Send("eForms/eFormHome.aspx", home, "__EVENTARGUMENT", "Delete##WE00000242").Headers.Location.OriginalString);
             Assert.Equal(0, (int)Sql("SELECT COUNT(*) FROM WEBEFORM_MASTER WHERE EFORMID = 'WE00000242'"));
         }
     }
