@@ -1,0 +1,62 @@
+using System.Collections.Generic;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>The administration pages Main's Admin menu opens: the user editor (NewUser) editing ADMIN, a group with a
+    /// member (NewGroup), the audit trail's search (AuditTrail, Mode 1) and the workflow designer's first page.</summary>
+    [Collection("site")]
+    public class PagesAdminAuditTests : SitePage
+    {
+        public PagesAdminAuditTests(SiteFixture site) : base(site, hidden: true) { }
+
+        [Fact]
+        public void TheUserEditorSavesAdminsFullNameAndKeepsHisGroup()
+        {
+            Login();
+            object name = Sql("SELECT FULLNAME FROM USERMASTER WHERE USERID = 'UR0001'"), mail = Sql("SELECT EMAIL FROM USERMASTER WHERE USERID = 'UR0001'");
+            const string page = "NewUser.aspx?ACTIONTYPE=2&UserType=NormalUser&USERID=UR0001";
+            string form = Get(page);
+            Assert.DoesNotContain("valid Boolean", form);
+            try
+            {
+                // as the browser posts it: his ticked group and options, the boxes typed in
+                Post(page, form, "__EVENTARGUMENT", "SAVE", "txtUser", "ADMIN", "txtFullName", "Site Administrator", "txtEmail", "admin@example.org", "clbxGroups", "GR0001",
+                    "mnuUserOptions$ITC0$chkUserOptions1", "mnuUserOptions$ITC0$chkUserOptions1", "mnuUserOptions$ITC0$chkUserOptions2", "mnuUserOptions$ITC0$chkUserOptions2");
+                Assert.Equal("Site Administrator", Sql("SELECT FULLNAME FROM USERMASTER WHERE USERID = 'UR0001'"));
+                Assert.Equal("1", Sql("SELECT COUNT(*) FROM USERGROUP WHERE USERID = 'UR0001' AND GROUPID = 'GR0001'").ToString());
+            }
+            finally { Sql("UPDATE USERMASTER SET FULLNAME = '" + name + "', EMAIL = " + (mail is System.DBNull ? "NULL" : "'" + mail + "'") + " WHERE USERID = 'UR0001'"); }
+        }
+
+        [Fact]
+        public void AGroupIsStoredWithTheMemberTicked()
+        {
+            Login();
+            const string page = "NewGroup.aspx?ACTIONTYPE=1&GROUPID=0";
+            Post(page, Get(page), "__EVENTARGUMENT", "SAVE", "txtName", "Reviewers", "ClbxUser", "UR0001", "mnuDefaultSecurity$ITC0$chkGroup0", "mnuDefaultSecurity$ITC0$chkGroup0");
+            Assert.Equal("1", Sql("SELECT COUNT(*) FROM USERGROUP U, GROUPMASTER G WHERE U.GROUPID = G.GROUPID AND G.GROUPNAME = 'Reviewers' AND U.USERID = 'UR0001'").ToString());
+        }
+
+        [Fact]
+        public void TheAuditTrailListsItsUsersAndShowsARecordedEventUnderItsFolder()
+        {
+            Sql("INSERT INTO AUDITEVENT (FILEID, USERID, EVENT, EVENTTIME, REMARKS) VALUES ('FL00000001', 'UR0001', 6, GETDATE(), 'renamed for the audit test')");
+            Login();
+            const string page = "AuditTrail.aspx?FID=&Mode=1";
+            string form = Get(page);
+            Assert.Matches("<option value=\"UR0001\">\\s*ADMIN\\s*</option>", form);   // lstUser inside chkUser, as FillUsers reads it
+            string shown = Post(page, form, "__EVENTTARGET", "gvEvent");
+            Assert.Matches("<td[^>]*>offer.txt</td>", shown);
+            Assert.Matches("<td[^>]*>Contracts\\\\offer.txt</td>", shown);
+        }
+
+        [Fact]
+        public void TheWorkflowDesignerOpensWithItsProfileList()
+        {
+            Login();
+            string page = Get("WFNewWorkflow.aspx?MODE=N");
+            Assert.DoesNotContain("Object reference", page);
+        }
+    }
+}
