@@ -23,7 +23,7 @@ Public Class SignRequestMaster
     Private _SignFileInfo() As SignRequest_FileInfo
     Private _SignRecipient() As SignRequest_Recipients
     Private _SignReqHistoryEventlog() As SignReqHistory_eventlog
-    Private _SignInfo() As SignRequestSignInfo
+    Private _SignInfo() As SignRequestSignInfo = {}   ' none until signature fields are placed (CreateSignRequest sends without)
 
     Public Property LastActivityDate As DateTime? Implements ISignRequestMaster.LastActivityDate
         Get
@@ -627,8 +627,7 @@ Public Class SignRequestMaster
             Dim SIGNINFO_PAGENUM As String = ""
 
             ' All six signature-field lists use ♠ and stay parallel, one entry per field. A
-            ' location or size value may therefore contain commas. If SignInfo is Nothing, the
-            ' loop throws and the call returns False.
+            ' location or size value may therefore contain commas. With no fields they stay empty.
             For Each reqSignRequestSignInfo As SignRequestSignInfo In Me.SignInfo
                 If reqSignRequestSignInfo IsNot Nothing Then
                     If SIGNINFO_FIELDTYPE = "" Then

@@ -4,7 +4,8 @@
      comments. Share posts back __EVENTARGUMENT "SHARE##" (CreateSharedLink.Page_Load, PerformSave); "ADDMORE##ids" adds files. --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
-<head runat="server"><title>Shared link</title><link rel="stylesheet" href="css/site.css" /></head>
+<head runat="server"><title>Shared link</title><link rel="stylesheet" href="css/site.css" />
+<script type="text/javascript">function CloseSharedWindow() { if (parent && parent !== window && parent.CloseSharedWindow) parent.CloseSharedWindow(); }</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
@@ -30,7 +31,7 @@
     <tr><td><dx:ASPxLabel ID="ASPxLabel6" runat="server" Text="Comments" /></td><td><dx:ASPxMemo ID="txtShareComments" runat="server" /></td></tr>
     <tr id="tr7" runat="server"><td colspan="2">
       <dx:ASPxButton ID="btnShare" runat="server" Text="Share" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('','SHARE##');}" />
-      <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(){parent.CloseSharedWindow();}" />
+      <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(){CloseSharedWindow();}" />
       <dx:ASPxButton ID="btnAddMore" runat="server" Text="Add more" AutoPostBack="false" /></td></tr>
     <tr id="tr8" runat="server"><td colspan="2">
       <asp:UpdatePanel ID="UPFiles" runat="server" UpdateMode="Conditional"><ContentTemplate>

@@ -52,6 +52,18 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void ASignRequestWithARecipientAndNoFieldsIsSentAndStored()
+        {
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000911', 'deed.pdf', 'Deed', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x25504446, 'N')");
+            Login();
+            Get("Main.aspx");   // the explorer opens the library's connection
+            const string page = "CreateSignRequest.aspx?LOC=FL00000911&MODE=N";
+            string added = Post(page, Get(page), "__EVENTTARGET", "GRDRecep", "__EVENTARGUMENT", "INSERTROW|RecptName=Erin+Signer&RecptEmail=erin@example.org");
+            Post(page, added, "__EVENTARGUMENT", "SEND");
+            Assert.Equal("erin@example.org", Sql("SELECT R.RECIPIENTEMAILID FROM SIGNREQUEST_RECIPIENTS R, SIGNREQUEST_FILEINFO F WHERE R.TOKENID = F.TOKENID AND F.FILEID = 'FL00000911'"));
+        }
+
+        [Fact]
         public void TheWorkflowDesignerOpensWithItsProfileList()
         {
             Login();

@@ -42,6 +42,7 @@ function OnMainMenuItemClick(s, e) {
     case 'TIUsersGroups': mnuOpen('Users_Groups.aspx', 'Users and groups'); break;
     case 'TIAuditTrail': mnuOpen('AuditTrail.aspx?FID=&Mode=1', 'Audit trail'); break;
     case 'TIWorkflows': mnuOpen('WFList.aspx', 'Workflows'); break;
+    case 'TISiteURL': mnuOpen('DefaultSiteURL.aspx', 'Site address'); break;   // the address the links hand out (WEBHOST)
     case 'TIEforms': location.href = 'eForms/eFormHome.aspx'; break;
     case 'TITasks': location.href = 'TaskMain.aspx'; break;
     case 'Properties': if (mnuNeed(it.id)) mnuOpen('PropertyForm.aspx?FID=' + q(it.id), 'Properties'); break;
