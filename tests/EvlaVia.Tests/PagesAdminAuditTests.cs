@@ -52,6 +52,15 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void AnUploadAndADeleteFromTheExplorerReachTheAuditTrail()
+        {
+            Login();
+            string id = Upload("UploadFile.aspx?FolderID=FD00000001", "audited.txt", "kept for the audit");
+            Post("Main.aspx", Get("Main.aspx"), "__EVENTARGUMENT", "DeleteFileFolderList##" + id + "##true");
+            Assert.Equal("3,15", string.Join(",", new[] { Sql("SELECT MIN(EVENT) FROM AUDITEVENT WHERE FILEID = '" + id + "'"), Sql("SELECT MAX(EVENT) FROM AUDITEVENT WHERE FILEID = '" + id + "'") }));
+        }
+
+        [Fact]
         public void ASignRequestWithARecipientAndNoFieldsIsSentAndStored()
         {
             Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000911', 'deed.pdf', 'Deed', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x25504446, 'N')");
