@@ -42,6 +42,9 @@ function OnMainMenuItemClick(s, e) {
     case 'TIUsersGroups': mnuOpen('Users_Groups.aspx', 'Users and groups'); break;
     case 'TINewStatus': mnuOpen('FlagEntry.aspx', 'New status'); break;
     case 'TIOptions': mnuOpen('Option.aspx', 'Options'); break;   // its two-factor "Manage" opens TwoFAAuthApp
+    case 'TIAuditTrail': mnuOpen('AuditTrail.aspx?FID=&Mode=1', 'Audit trail'); break;
+    case 'TIWorkflows': mnuOpen('WFList.aspx', 'Workflows'); break;
+    case 'TISiteURL': mnuOpen('DefaultSiteURL.aspx', 'Site address'); break;   // the address the links hand out (WEBHOST)
     case 'TIEforms': location.href = 'eForms/eFormHome.aspx'; break;
     case 'TITasks': location.href = 'TaskMain.aspx'; break;
     case 'Properties': if (mnuNeed(it.id)) mnuOpen('PropertyForm.aspx?FID=' + q(it.id), 'Properties'); break;
@@ -60,6 +63,12 @@ function OnMainMenuItemClick(s, e) {
     case 'Task': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('DocumentTask.aspx?TaskType=TO&TID=&FID=' + q(mnuRowID()) + '&FNAME=' + q(mnuCell('NAME')), 'Task'); break;
     case 'AddToFavourites': if (mnuNeed(it.id)) __doPostBack('', 'ADDTOFAV##' + it.id); break;
     case 'RemoveFromFavourites': if (mnuNeed(it.id)) __doPostBack('', 'REMOVEFROMFAV##' + it.id); break;
+    // links of the grid's item (else the tree's folder): shared link, public link (SHARELINK), signature request; a
+    // request link uploads into the tree's folder; the pages close through the functions below
+    case 'TINEWSL': it = mnuItem(); if (mnuNeed(it.id)) mnuOpen('CreateSharedLink.aspx?MODE=N&FFID=' + q(it.id), 'Shared link'); break;
+    case 'PublicLink': if (mnuNeed(it.id)) mnuOpen('SharedLinkConfig.aspx?MODE=N&FFID=' + q(it.id) + '&TOKENID=&NAMEPATH=' + q(it.name), 'Public link'); break;
+    case 'TINEWRL': if (mnuNeed(fd, 'a folder')) mnuOpen('createreqlink.aspx?MODE=N&LOC=' + q(fd), 'Request link'); break;
+    case 'TINEWSR': if (mnuNeed(mnuRowID(), 'a PDF file')) mnuOpen('CreateSignRequest.aspx?MODE=N&LOC=' + q(mnuRowID()), 'Signature request'); break;
     case 'Clear Status': if (mnuNeed(it.id)) __doPostBack('', 'ClearStatus##' + it.id); break;
     default:
       if (mnuWorkflowItem(e.item)) break;
@@ -125,6 +134,10 @@ function UpdatemainSearch(what) { HideGeneralWindow(); __doPostBack('', what == 
 function OpenVersionNotes() { if (document.readyState == 'loading') document.addEventListener('DOMContentLoaded', OpenVersionNotes); else mnuOpen('VersionNote.aspx', 'Version notes'); }
 // the search options saved (Options.aspx): the popup closes, the search box reads them on its next search
 function updateSearchOptions() { HideGeneralWindow(); }
+function CloseSharedWindow() { HideGeneralWindow(); }
+function CloseRequestWindow() { HideGeneralWindow(); }
+function CloseSignRequestWindow() { HideGeneralWindow(); }
+function closePublicLink() { HideGeneralWindow(); }
 function ShowSaveSearch() { mnuOpen('SaveSearch.aspx', 'Save search'); }
 
 // The grid row's "Workflow" submenu (Main's GenerateWorkMenu): built by the server for the right-clicked document
