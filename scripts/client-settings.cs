@@ -12,3 +12,15 @@ key.SetValue("LNCULTURE", "en-US");
 key.SetValue("LIn", "True");   // signed in: the add-ins ask for it (and a running dvClient) before each job
 key.Close();
 System.Console.WriteLine("client settings set: SYSLG=UR0001 SQLINSTANCENAME=127.0.0.1," + port + " DBNAME=" + db);
+// The user's working folder (user setting DVPath, ending with a separator): the scanning station keeps its scanned
+// pages and ADR templates under it (<DVPath>Melranex/Scanner, <DVPath>Melranex/ADR).
+LoadAssembly("System.Data");
+string dvpath = System.IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData), "DVSB") + System.IO.Path.DirectorySeparatorChar;
+using (var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + port + ";Initial Catalog=" + db + ";User ID=DVSBSA;Password=" + pwd))
+{
+    c.Open();
+    var cmd = new System.Data.SqlClient.SqlCommand("DELETE FROM USER_SETTINGS WHERE USERID='UR0001' AND TAGCODE='DVPath'; INSERT INTO USER_SETTINGS (USERID,TAGCODE,DEFAULTVALUE,CURRENTVALUE) VALUES ('UR0001','DVPath',@P,@P)", c);
+    cmd.Parameters.AddWithValue("@P", dvpath);
+    cmd.ExecuteNonQuery();
+}
+System.Console.WriteLine("user setting DVPath=" + dvpath);

@@ -356,6 +356,12 @@ Partial Public Class frmgdpict_scanner
             PropProfSim.ObjDB = objdb
             PropProfSim.createDSFl_prof()
             If dtADR.Columns.Count = 0 Then createTableADR()
+            ' the changes made to pages (the undo list): each one's step, action, view, snapshot and page file before it
+            If dtChanges.Columns.Count = 0 Then
+                dtChanges.Columns.Add("PKID", GetType(Integer)) : dtChanges.Columns.Add("ACTIONID", GetType(Integer)) : dtChanges.Columns.Add("VIEWMODE", GetType(Integer))
+                dtChanges.Columns.Add("DSNAME") : dtChanges.Columns.Add("UNDOFLAG", GetType(Integer)) : dtChanges.Columns.Add("CURRENT_PAGENAME")
+                dtChanges.Columns.Add("PAGEID", GetType(Integer)) : dtChanges.Columns.Add("ACTION NAME")
+            End If
             AddComboItems()
             FillScanJobs()
             If dsScan_Setting.Tables(0).Rows.Count > 0 Then
@@ -369,6 +375,8 @@ Partial Public Class frmgdpict_scanner
                 root.Expanded = True
             End If
             enable_Disable_Import(0)
+            ' the window opens on the thumbnails, with the thumbnails' command groups
+            tbtnThumbnail.Checked = True
         Catch ex As Exception
             GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
         End Try

@@ -262,8 +262,8 @@ Partial Public Class frmgdpict_scanner
                 ' Quotes are doubled so the id stays inside the SQL literal.
                 ds = objdb.cmdDataset("SELECT S.SECTIONNAME,S.SECTIONID,S.DEFAULTSECTION FROM  SECTION S WHERE S.FOLDERID='" & strdrpid.Replace("'", "''") & "' AND SECTYPE = 0 ORDER BY S.ORDERID")
                 ' When the folder has no SECTYPE 0 sections, type 1 sections are read using the
-                ' parent segment's id.
-                If ds.Tables(0).Rows.Count = 0 Then
+                ' parent segment's id (a cabinet's parent is the root, which has none).
+                If ds.Tables(0).Rows.Count = 0 AndAlso IO.Path.GetFileName(IO.Path.GetDirectoryName(sectionid)).Length >= 10 Then
                     strdrpid = IO.Path.GetFileName(IO.Path.GetDirectoryName(sectionid)).ToString.Substring(0, 10)
                     ds = objdb.cmdDataset("SELECT S.SECTIONNAME,S.SECTIONID,S.DEFAULTSECTION FROM  SECTION S WHERE S.FOLDERID='" & strdrpid.Replace("'", "''") & "' AND SECTYPE = 1 ORDER BY S.ORDERID")
                 End If

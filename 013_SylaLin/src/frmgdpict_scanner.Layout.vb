@@ -551,200 +551,118 @@ Partial Class frmgdpict_scanner
         Me.RibbonControlScanner.RepositoryItems.Add(Me.RepositoryItemTextEdit3)
         Me.RibbonControlScanner.Pages.Add(Me.RibbonPage1)
         Me.RibbonPage1.Text = "Scan"
+        ' the commands in groups by their work; page view shows the page groups, the thumbnails the document groups
+        Me.RibbonPage1.Groups.Add(Me.rpgView)
+        Me.rpgView.Text = "View"
+        Me.rpgView.ItemLinks.Add(Me.tbtnThumbnail)
+        Me.rpgView.ItemLinks.Add(Me.tbtnPageView)
+        Me.rpgView.ItemLinks.Add(Me.ttbarzoomth)
+        Me.rpgView.ItemLinks.Add(Me.ttbarzoompg)
+        Me.rpgView.ItemLinks.Add(Me.tbtnActualSize)
+        Me.rpgView.ItemLinks.Add(Me.tbtnFitWidth)
+        Me.rpgView.ItemLinks.Add(Me.tbtnFitHeight)
+        Me.rpgView.ItemLinks.Add(Me.tbtnfitpage)
+        Me.rpgView.ItemLinks.Add(Me.tbtnZoom)
+        Me.rpgView.ItemLinks.Add(Me.tbtnpan)
+        Me.rpgView.ItemLinks.Add(Me.tbtnAreaSelection)
+        Me.rpgView.ItemLinks.Add(Me.btnMousewheel)
+        Me.RibbonPage1.Groups.Add(Me.rpgRotate)
+        Me.rpgRotate.Text = "Rotate"
+        Me.rpgRotate.ItemLinks.Add(Me.tbtnRotateleft)
+        Me.rpgRotate.ItemLinks.Add(Me.tbtnRotateright)
+        Me.rpgRotate.ItemLinks.Add(Me.tbtnDeskew)
+        Me.RibbonPage1.Groups.Add(Me.rpgEdit)
+        Me.rpgEdit.Text = "Edit"
+        Me.rpgEdit.ItemLinks.Add(Me.tbtnCut)
+        Me.rpgEdit.ItemLinks.Add(Me.tbtnCopy)
+        Me.rpgEdit.ItemLinks.Add(Me.tbtnPaste)
+        Me.rpgEdit.ItemLinks.Add(Me.tbtnSplit)
+        Me.rpgEdit.ItemLinks.Add(Me.tbtnDelPg)
+        Me.rpgEdit.ItemLinks.Add(Me.tbtnDeleteDoc)
+        Me.rpgEdit.ItemLinks.Add(Me.tbtnDeletetillend)
+        Me.rpgEdit.ItemLinks.Add(Me.tbtnDelblnkpg)
+        Me.RibbonPage1.Groups.Add(Me.rpgMerge)
+        Me.rpgMerge.Text = "Merge"
+        Me.rpgMerge.ItemLinks.Add(Me.tbtnMrgPrev)
+        Me.rpgMerge.ItemLinks.Add(Me.tbtnMrgNext)
+        Me.RibbonPage1.Groups.Add(Me.rpgRescan)
+        Me.rpgRescan.Text = "Rescan"
+        Me.rpgRescan.ItemLinks.Add(Me.tbtnReplaceRescan)
+        Me.rpgRescan.ItemLinks.Add(Me.tbtnInsertRescan)
+        Me.rpgRescan.ItemLinks.Add(Me.tbtnReplaceSelRescan)
+        Me.rpgRescan.ItemLinks.Add(Me.tbtnApngPage)
+        Me.RibbonPage1.Groups.Add(Me.rpgSplitPgview)
+        Me.rpgSplitPgview.Text = "Pages"
+        Me.rpgSplitPgview.ItemLinks.Add(Me.tbtnFirstPg)
+        Me.rpgSplitPgview.ItemLinks.Add(Me.tbtnPrevPg)
+        Me.rpgSplitPgview.ItemLinks.Add(Me.tbstPageno)
+        Me.rpgSplitPgview.ItemLinks.Add(Me.tbtnNextPg)
+        Me.rpgSplitPgview.ItemLinks.Add(Me.tbtnLastPg)
+        Me.rpgSplitPgview.ItemLinks.Add(Me.tbtnPrevDoc)
+        Me.rpgSplitPgview.ItemLinks.Add(Me.bstDoc)
+        Me.rpgSplitPgview.ItemLinks.Add(Me.tbtnNextDoc)
+        Me.rpgSplitPgview.ItemLinks.Add(Me.tbtnSplitPgView)
+        Me.rpgSplitPgview.ItemLinks.Add(Me.tbtnPgViewDelPg)
         Me.RibbonPage1.Groups.Add(Me.rpgClarity)
+        Me.rpgClarity.Text = "Clarity"
         Me.rpgClarity.ItemLinks.Add(Me.ttbarbrightness)
         Me.rpgClarity.ItemLinks.Add(Me.ttBarContrast)
-        Me.rpgClarity.ItemLinks.Add(Me.BarButtonItem1)
-        Me.rpgClarity.ItemLinks.Add(Me.tbtnRotateright)
-        Me.rpgClarity.ItemLinks.Add(Me.tbtnRotateleft)
-        Me.rpgClarity.ItemLinks.Add(Me.BarEditItem7)
-        Me.rpgClarity.ItemLinks.Add(Me.tbtnCut)
-        Me.rpgClarity.ItemLinks.Add(Me.tbtnCopy)
-        Me.rpgClarity.ItemLinks.Add(Me.tbtnPaste)
-        Me.rpgClarity.ItemLinks.Add(Me.tbtnDelPg)
-        Me.rpgClarity.ItemLinks.Add(Me.tbtnDeleteDoc)
-        Me.rpgClarity.ItemLinks.Add(Me.tbtnDeletetillend)
-        Me.RibbonPage1.Groups.Add(Me.rpgView)
-        Me.rpgView.ItemLinks.Add(Me.BarEditItem8)
-        Me.rpgView.ItemLinks.Add(Me.BarButtonItem7)
-        Me.rpgView.ItemLinks.Add(Me.BarButtonItem8)
-        Me.rpgView.ItemLinks.Add(Me.tbtnSplit)
-        Me.rpgView.ItemLinks.Add(Me.BarButtonItem11)
-        Me.rpgView.ItemLinks.Add(Me.BarButtonItem12)
-        Me.rpgView.ItemLinks.Add(Me.BarButtonItem13)
-        Me.rpgView.ItemLinks.Add(Me.BarButtonItem14)
-        Me.rpgView.ItemLinks.Add(Me.BarButtonItem15)
-        Me.rpgView.ItemLinks.Add(Me.tbtnPgViewDelPg)
-        Me.rpgView.ItemLinks.Add(Me.tbtnDespek)
-        Me.rpgView.ItemLinks.Add(Me.tbtnDeskew)
-        Me.RibbonPage1.Groups.Add(Me.rpgRotate)
-        Me.rpgRotate.ItemLinks.Add(Me.tbtnCrop)
-        Me.rpgRotate.ItemLinks.Add(Me.tbtnBorderRemoval)
-        Me.rpgRotate.ItemLinks.Add(Me.tbtnDilate)
-        Me.rpgRotate.ItemLinks.Add(Me.tbtnErode)
-        Me.rpgRotate.ItemLinks.Add(Me.tbtnRGB)
-        Me.rpgRotate.ItemLinks.Add(Me.tbtnBnW)
-        Me.rpgRotate.ItemLinks.Add(Me.tbtnGrayS)
-        Me.rpgRotate.ItemLinks.Add(Me.ttbarRed)
-        Me.rpgRotate.ItemLinks.Add(Me.ttbargreen)
-        Me.rpgRotate.ItemLinks.Add(Me.ttbarblue)
-        Me.rpgRotate.ItemLinks.Add(Me.tbtnReset)
-        Me.rpgRotate.ItemLinks.Add(Me.BarButtonItem29)
-        Me.RibbonPage1.Groups.Add(Me.rpgRescan)
-        Me.rpgRescan.ItemLinks.Add(Me.BarButtonItem30)
-        Me.rpgRescan.ItemLinks.Add(Me.BarButtonItem5)
-        Me.rpgRescan.ItemLinks.Add(Me.BarButtonItem6)
-        Me.rpgRescan.ItemLinks.Add(Me.tbtnThumbnail)
-        Me.rpgRescan.ItemLinks.Add(Me.tbtnPageView)
-        Me.rpgRescan.ItemLinks.Add(Me.BarButtonItem10)
-        Me.rpgRescan.ItemLinks.Add(Me.BarButtonItem31)
-        Me.rpgRescan.ItemLinks.Add(Me.tbtnDeleteBlnkPg)
-        Me.rpgRescan.ItemLinks.Add(Me.BarEditItem6)
-        Me.rpgRescan.ItemLinks.Add(Me.tbtnDelblnkpg)
-        Me.rpgRescan.ItemLinks.Add(Me.BarEditItem12)
-        Me.rpgRescan.ItemLinks.Add(Me.tbtnReplaceRescan)
-        Me.RibbonPage1.Groups.Add(Me.rpgEdit)
-        Me.rpgEdit.ItemLinks.Add(Me.tbtnInsertRescan)
-        Me.rpgEdit.ItemLinks.Add(Me.tbtnReplaceSelRescan)
-        Me.rpgEdit.ItemLinks.Add(Me.BarButtonItem36)
-        Me.rpgEdit.ItemLinks.Add(Me.BarButtonItem37)
-        Me.rpgEdit.ItemLinks.Add(Me.ttbarGamma)
-        Me.rpgEdit.ItemLinks.Add(Me.BarEditItem4)
-        Me.rpgEdit.ItemLinks.Add(Me.tbtnMrgPrev)
-        Me.rpgEdit.ItemLinks.Add(Me.tbtnMrgNext)
-        Me.rpgEdit.ItemLinks.Add(Me.BarButtonItem28)
-        Me.rpgEdit.ItemLinks.Add(Me.tbtnArrow)
-        Me.rpgEdit.ItemLinks.Add(Me.tbtnpan)
-        Me.rpgEdit.ItemLinks.Add(Me.tbtnZoom)
-        Me.RibbonPage1.Groups.Add(Me.rpgDelete)
-        Me.rpgDelete.ItemLinks.Add(Me.tbtnAreaSelection)
-        Me.rpgDelete.ItemLinks.Add(Me.tbtnFirstPg)
-        Me.rpgDelete.ItemLinks.Add(Me.tbtnPrevPg)
-        Me.rpgDelete.ItemLinks.Add(Me.tbstPageno)
-        Me.rpgDelete.ItemLinks.Add(Me.tbtnNextPg)
-        Me.rpgDelete.ItemLinks.Add(Me.tbtnLastPg)
-        Me.rpgDelete.ItemLinks.Add(Me.tbtnApngPage)
-        Me.rpgDelete.ItemLinks.Add(Me.tbtnSelectJob)
-        Me.rpgDelete.ItemLinks.Add(Me.tbtnProfilebasedfiling)
-        Me.rpgDelete.ItemLinks.Add(Me.tbtnregularfilling)
-        Me.rpgDelete.ItemLinks.Add(Me.tbtnSavetodisk)
-        Me.rpgDelete.ItemLinks.Add(Me.tbtnRemovePunchHole)
+        Me.rpgClarity.ItemLinks.Add(Me.ttbarGamma)
+        Me.RibbonPage1.Groups.Add(Me.rpgColor)
+        Me.rpgColor.Text = "Colour"
+        Me.rpgColor.ItemLinks.Add(Me.tbtnNegate)
+        Me.rpgColor.ItemLinks.Add(Me.tbtnGrayS)
+        Me.rpgColor.ItemLinks.Add(Me.tbtnBnW)
+        Me.rpgColor.ItemLinks.Add(Me.tbtnRGB)
+        Me.rpgColor.ItemLinks.Add(Me.ttbarRed)
+        Me.rpgColor.ItemLinks.Add(Me.ttbargreen)
+        Me.rpgColor.ItemLinks.Add(Me.ttbarblue)
         Me.RibbonPage1.Groups.Add(Me.rpgImageCorr)
-        Me.rpgImageCorr.ItemLinks.Add(Me.tbtnRedact)
+        Me.rpgImageCorr.Text = "Image correction"
+        Me.rpgImageCorr.ItemLinks.Add(Me.tbtnDespek)
+        Me.rpgImageCorr.ItemLinks.Add(Me.tbtnBorderRemoval)
+        Me.rpgImageCorr.ItemLinks.Add(Me.tbtnDilate)
+        Me.rpgImageCorr.ItemLinks.Add(Me.tbtnErode)
+        Me.rpgImageCorr.ItemLinks.Add(Me.tbtnRemovePunchHole)
         Me.rpgImageCorr.ItemLinks.Add(Me.tbtnEdgeFillup)
         Me.rpgImageCorr.ItemLinks.Add(Me.tbtnApplytoAllEdgeFillup)
         Me.rpgImageCorr.ItemLinks.Add(Me.tbtnSettingsEdgeFillup)
-        Me.rpgImageCorr.ItemLinks.Add(Me.btnMousewheel)
-        Me.rpgImageCorr.ItemLinks.Add(Me.btnMouseWheelMode)
-        Me.rpgImageCorr.ItemLinks.Add(Me.btnMouseWheelPageChanging)
-        Me.rpgImageCorr.ItemLinks.Add(Me.btnMouseWheelPageScroll)
-        Me.rpgImageCorr.ItemLinks.Add(Me.btnMouseWheelZoomChange)
-        Me.rpgImageCorr.ItemLinks.Add(Me.tbtnFolderRename)
-        Me.rpgImageCorr.ItemLinks.Add(Me.tbtnFolderRefresh)
-        Me.rpgImageCorr.ItemLinks.Add(Me.tbtnFolderNew)
-        Me.RibbonPage1.Groups.Add(Me.rpgColor)
-        Me.rpgColor.ItemLinks.Add(Me.tbtnFolderDelete)
-        Me.rpgColor.ItemLinks.Add(Me.tbtnTurkish)
-        Me.rpgColor.ItemLinks.Add(Me.tbtnApplytoallcrop)
-        Me.rpgColor.ItemLinks.Add(Me.BarButtonItem17)
-        Me.rpgColor.ItemLinks.Add(Me.BarButtonItem18)
-        Me.rpgColor.ItemLinks.Add(Me.BarButtonItem19)
-        Me.rpgColor.ItemLinks.Add(Me.BarButtonItem20)
-        Me.rpgColor.ItemLinks.Add(Me.tbtnSplitPgView)
-        Me.rpgColor.ItemLinks.Add(Me.tbtnDeskewPg)
-        Me.rpgColor.ItemLinks.Add(Me.tbtbZoneOCR)
-        Me.rpgColor.ItemLinks.Add(Me.tbstTotalPages)
-        Me.rpgColor.ItemLinks.Add(Me.BarButtonItem3)
-        Me.RibbonPage1.Groups.Add(Me.rpgReset)
-        Me.rpgReset.ItemLinks.Add(Me.BarButtonItem4)
-        Me.rpgReset.ItemLinks.Add(Me.BarButtonItem9)
-        Me.rpgReset.ItemLinks.Add(Me.BarButtonItem16)
-        Me.rpgReset.ItemLinks.Add(Me.tbtnScanSettings)
-        Me.rpgReset.ItemLinks.Add(Me.tbtnSelectionErase)
-        Me.rpgReset.ItemLinks.Add(Me.tbtnclosecrop)
-        Me.rpgReset.ItemLinks.Add(Me.tbtnapplycrop)
-        Me.rpgReset.ItemLinks.Add(Me.tbtnresetcrop)
-        Me.rpgReset.ItemLinks.Add(Me.tbtnclosecrop1)
-        Me.rpgReset.ItemLinks.Add(Me.tbtnApplycrop1)
-        Me.rpgReset.ItemLinks.Add(Me.BarStaticItem1)
-        Me.rpgReset.ItemLinks.Add(Me.tbtnresetcrop1)
-        Me.RibbonPage1.Groups.Add(Me.rpgMerge)
-        Me.rpgMerge.ItemLinks.Add(Me.tbtnSmallErase)
-        Me.rpgMerge.ItemLinks.Add(Me.tbtnMediumErase)
-        Me.rpgMerge.ItemLinks.Add(Me.tbtnLargeErase)
-        Me.rpgMerge.ItemLinks.Add(Me.tbtnErase)
-        Me.rpgMerge.ItemLinks.Add(Me.tbspnLeft)
-        Me.rpgMerge.ItemLinks.Add(Me.tbspnTop)
-        Me.rpgMerge.ItemLinks.Add(Me.tbspnHeight)
-        Me.rpgMerge.ItemLinks.Add(Me.tbspnWidth)
-        Me.rpgMerge.ItemLinks.Add(Me.BarButtonItem2)
-        Me.rpgMerge.ItemLinks.Add(Me.tbtnNegate)
-        Me.rpgMerge.ItemLinks.Add(Me.tbtnPrevDoc)
-        Me.rpgMerge.ItemLinks.Add(Me.bstDoc)
-        Me.RibbonPage1.Groups.Add(Me.rpgSplitPgview)
-        Me.rpgSplitPgview.ItemLinks.Add(Me.tbtnNextDoc)
-        Me.rpgSplitPgview.ItemLinks.Add(Me.bstspace)
-        Me.rpgSplitPgview.ItemLinks.Add(Me.tbtnUndo)
-        Me.rpgSplitPgview.ItemLinks.Add(Me.BarEditItem3)
-        Me.rpgSplitPgview.ItemLinks.Add(Me.tbstBlbkPg)
-        Me.rpgSplitPgview.ItemLinks.Add(Me.BarToolbarsListItem1)
-        Me.rpgSplitPgview.ItemLinks.Add(Me.BarEditItem1)
-        Me.rpgSplitPgview.ItemLinks.Add(Me.BarEditItem2)
-        Me.rpgSplitPgview.ItemLinks.Add(Me.BarSubItem2)
-        Me.rpgSplitPgview.ItemLinks.Add(Me.ttbarzoomth)
-        Me.rpgSplitPgview.ItemLinks.Add(Me.BarEditItem22)
-        Me.rpgSplitPgview.ItemLinks.Add(Me.BarButtonItem56)
-        Me.RibbonPage1.Groups.Add(Me.rpgOCR)
-        Me.rpgOCR.ItemLinks.Add(Me.BarButtonItem57)
-        Me.rpgOCR.ItemLinks.Add(Me.BarButtonItem58)
-        Me.rpgOCR.ItemLinks.Add(Me.BarEditItem23)
-        Me.rpgOCR.ItemLinks.Add(Me.BarEditItem24)
-        Me.rpgOCR.ItemLinks.Add(Me.BarEditItem25)
-        Me.rpgOCR.ItemLinks.Add(Me.BarButtonItem59)
-        Me.rpgOCR.ItemLinks.Add(Me.BarEditItem26)
-        Me.rpgOCR.ItemLinks.Add(Me.BarEditItem27)
-        Me.rpgOCR.ItemLinks.Add(Me.BarEditItem30)
-        Me.rpgOCR.ItemLinks.Add(Me.BarButtonItem60)
-        Me.rpgOCR.ItemLinks.Add(Me.BarEditItem31)
-        Me.rpgOCR.ItemLinks.Add(Me.BarEditItem32)
-        Me.RibbonPage1.Groups.Add(Me.rpgSettings)
-        Me.rpgSettings.ItemLinks.Add(Me.BarEditItem33)
-        Me.rpgSettings.ItemLinks.Add(Me.BarEditItem20)
-        Me.rpgSettings.ItemLinks.Add(Me.BarEditItem21)
-        Me.rpgSettings.ItemLinks.Add(Me.tbtnActualSize)
-        Me.rpgSettings.ItemLinks.Add(Me.tbtnFitWidth)
-        Me.rpgSettings.ItemLinks.Add(Me.tbtnFitHeight)
-        Me.rpgSettings.ItemLinks.Add(Me.tbtnfitpage)
-        Me.rpgSettings.ItemLinks.Add(Me.ttbarzoompg)
-        Me.rpgSettings.ItemLinks.Add(Me.BarButtonItem52)
-        Me.rpgSettings.ItemLinks.Add(Me.BarButtonItem21)
-        Me.rpgSettings.ItemLinks.Add(Me.tbtnDocFirst11)
-        Me.rpgSettings.ItemLinks.Add(Me.tbtnlastdoc11)
-        Me.RibbonPage1.Groups.Add(Me.rpgBates)
-        Me.rpgBates.ItemLinks.Add(Me.BarStaticItem3)
-        Me.rpgBates.ItemLinks.Add(Me.tbtnPrevDoc11)
-        Me.rpgBates.ItemLinks.Add(Me.bstDoc1)
-        Me.rpgBates.ItemLinks.Add(Me.tbtnNextDoc11)
-        Me.rpgBates.ItemLinks.Add(Me.BarStaticItem4)
-        Me.rpgBates.ItemLinks.Add(Me.BarEditItem19)
-        Me.rpgBates.ItemLinks.Add(Me.tbtnBatesNumber)
-        Me.rpgBates.ItemLinks.Add(Me.tbtFile_Docs)
-        Me.rpgBates.ItemLinks.Add(Me.tbtnStamp)
-        Me.rpgBates.ItemLinks.Add(Me.tbtnHighlight)
-        Me.rpgBates.ItemLinks.Add(Me.tbClrHigh)
-        Me.rpgBates.ItemLinks.Add(Me.BarButtonItem53)
+        Me.rpgImageCorr.ItemLinks.Add(Me.tbtnDeskewPg)
+        Me.RibbonPage1.Groups.Add(Me.rpgDelete)
+        Me.rpgDelete.Text = "Crop and erase"
+        Me.rpgDelete.ItemLinks.Add(Me.tbtnCrop)
+        Me.rpgDelete.ItemLinks.Add(Me.tbspnLeft)
+        Me.rpgDelete.ItemLinks.Add(Me.tbspnTop)
+        Me.rpgDelete.ItemLinks.Add(Me.tbspnWidth)
+        Me.rpgDelete.ItemLinks.Add(Me.tbspnHeight)
+        Me.rpgDelete.ItemLinks.Add(Me.tbtnapplycrop)
+        Me.rpgDelete.ItemLinks.Add(Me.tbtnresetcrop)
+        Me.rpgDelete.ItemLinks.Add(Me.tbtnclosecrop)
+        Me.rpgDelete.ItemLinks.Add(Me.tbtnApplytoallcrop)
+        Me.rpgDelete.ItemLinks.Add(Me.tbtnErase)
+        Me.rpgDelete.ItemLinks.Add(Me.tbtnSelectionErase)
+        Me.rpgDelete.ItemLinks.Add(Me.tbtnRedact)
         Me.RibbonPage1.Groups.Add(Me.rpgHighlight)
-        Me.rpgHighlight.ItemLinks.Add(Me.BarButtonItem54)
-        Me.rpgHighlight.ItemLinks.Add(Me.BarEditItem17)
-        Me.rpgHighlight.ItemLinks.Add(Me.BarEditItem18)
-        Me.rpgHighlight.ItemLinks.Add(Me.btxtprefix)
-        Me.rpgHighlight.ItemLinks.Add(Me.bspnstartnum)
-        Me.rpgHighlight.ItemLinks.Add(Me.bspndigits)
-        Me.rpgHighlight.ItemLinks.Add(Me.btxtSuffix)
-        Me.rpgHighlight.ItemLinks.Add(Me.BarEditItem5)
-        Me.rpgHighlight.ItemLinks.Add(Me.BarEditItem14)
-        Me.rpgHighlight.ItemLinks.Add(Me.BarEditItem15)
-        Me.rpgHighlight.ItemLinks.Add(Me.BarEditItem16)
+        Me.rpgHighlight.Text = "Annotate"
+        Me.rpgHighlight.ItemLinks.Add(Me.tbtnHighlight)
+        Me.rpgHighlight.ItemLinks.Add(Me.tbClrHigh)
+        Me.rpgHighlight.ItemLinks.Add(Me.tbtnStamp)
+        Me.RibbonPage1.Groups.Add(Me.rpgOCR)
+        Me.rpgOCR.Text = "OCR"
+        Me.rpgOCR.ItemLinks.Add(Me.tbtbZoneOCR)
+        Me.RibbonPage1.Groups.Add(Me.rpgReset)
+        Me.rpgReset.Text = "Undo"
+        Me.rpgReset.ItemLinks.Add(Me.tbtnUndo)
+        Me.rpgReset.ItemLinks.Add(Me.BarEditItem3)
+        Me.rpgReset.ItemLinks.Add(Me.tbtnReset)
+        Me.RibbonPage1.Groups.Add(Me.rpgSettings)
+        Me.rpgSettings.Text = "Scan"
+        Me.rpgSettings.ItemLinks.Add(Me.tbtnScanSettings)
+        Me.rpgSettings.ItemLinks.Add(Me.tbtnProfilebasedfiling)
+        Me.rpgSettings.ItemLinks.Add(Me.tbtnregularfilling)
+        Me.rpgSettings.ItemLinks.Add(Me.BarButtonItem57)
+        Me.rpgSettings.ItemLinks.Add(Me.tbstTotalPages)
+        Me.rpgSettings.ItemLinks.Add(Me.tbstBlbkPg)
         Me.popmnuOCRLang.ItemLinks.Add(Me.popbtnOCRArabic)
         Me.popmnuOCRLang.ItemLinks.Add(Me.popbtnOCRBulgarian)
         Me.popmnuOCRLang.ItemLinks.Add(Me.popbtnOCRCatalan)
@@ -847,6 +765,124 @@ Partial Class frmgdpict_scanner
         Me.BarManager1.Form = Me
         Me.ttbarbrightness.Edit = Me.rptbBrightness
         Me.ttBarContrast.Edit = Me.rptbContrast
+        ' each command's caption: the project's text where one fits, else its name
+        Me.tbtnThumbnail.Caption = My.Resources.Resources.Thumbnail_Text
+        Me.tbtnPageView.Caption = My.Resources.Resources.Scanner_RibbonPagePg_Text
+        Me.ttbarzoomth.Caption = "Zoom"
+        Me.ttbarzoompg.Caption = "Zoom"
+        Me.tbtnActualSize.Caption = "Actual size"
+        Me.tbtnFitWidth.Caption = "Fit width"
+        Me.tbtnFitHeight.Caption = "Fit height"
+        Me.tbtnfitpage.Caption = "Fit page"
+        Me.tbtnZoom.Caption = "Zoom area"
+        Me.tbtnpan.Caption = "Pan"
+        Me.tbtnAreaSelection.Caption = "Select area"
+        Me.btnMousewheel.Caption = "Mouse wheel"
+        Me.btnMouseWheelPageChanging.Caption = "Change page"
+        Me.btnMouseWheelPageScroll.Caption = "Scroll page"
+        Me.btnMouseWheelZoomChange.Caption = "Zoom"
+        Me.tbtnRotateleft.Caption = My.Resources.Resources.Scanner_dtchanges_act_rotateleft
+        Me.tbtnRotateright.Caption = My.Resources.Resources.Scanner_dtchanges_act_rotateright
+        Me.tbtnDeskew.Caption = My.Resources.Resources.Scanner_dtchanges_act_deskew
+        Me.tbtnCut.Caption = My.Resources.Resources.Scanner_Cut
+        Me.tbtnCopy.Caption = "Copy"
+        Me.tbtnPaste.Caption = My.Resources.Resources.Scanner_Paste
+        Me.tbtnSplit.Caption = My.Resources.Resources.Scanner_dtchanges_act_split
+        Me.tbtnDelPg.Caption = My.Resources.Resources.Scanner_dtchanges_act_delpg
+        Me.tbtnDeleteDoc.Caption = My.Resources.Resources.Scanner_dtchanges_act_deldoc
+        Me.tbtnDeletetillend.Caption = My.Resources.Resources.Scanner_dtchanges_act_delEnd
+        Me.tbtnDelblnkpg.Caption = My.Resources.Resources.Scanner_dtchanges_act_delblnkpg
+        Me.tbtnMrgPrev.Caption = My.Resources.Resources.Scanner_dtchanges_act_MrgPrev
+        Me.tbtnMrgNext.Caption = My.Resources.Resources.Scanner_dtchanges_act_mrgnxt
+        Me.tbtnReplaceRescan.Caption = My.Resources.Resources.Scanner_dtchanges_act_rescanreplace
+        Me.tbtnInsertRescan.Caption = My.Resources.Resources.Scanner_dtchanges_act_rescanIns
+        Me.tbtnReplaceSelRescan.Caption = "Rescan and replace selected"
+        Me.tbtnApngPage.Caption = "Append page"
+        Me.tbtnFirstPg.Caption = "First page"
+        Me.tbtnPrevPg.Caption = "Previous page"
+        Me.tbstPageno.Caption = My.Resources.Resources.App_Page
+        Me.tbtnNextPg.Caption = "Next page"
+        Me.tbtnLastPg.Caption = "Last page"
+        Me.tbtnPrevDoc.Caption = "Previous document"
+        Me.bstDoc.Caption = My.Resources.Resources.Scanner_bstDoc_Caption
+        Me.tbtnNextDoc.Caption = "Next document"
+        Me.tbtnSplitPgView.Caption = My.Resources.Resources.Scanner_dtchanges_act_split
+        Me.tbtnPgViewDelPg.Caption = My.Resources.Resources.Scanner_dtchanges_act_delpg
+        Me.ttbarbrightness.Caption = My.Resources.Resources.Scanner_dtchanges_act_Bright
+        Me.ttBarContrast.Caption = My.Resources.Resources.Scanner_dtchanges_act_contra
+        Me.ttbarGamma.Caption = My.Resources.Resources.Scanner_dtchanges_act_Gamma
+        Me.tbtnNegate.Caption = My.Resources.Resources.Scanner_dtChanges_act_negate
+        Me.tbtnGrayS.Caption = My.Resources.Resources.Scanner_dtchanges_act_gray
+        Me.tbtnBnW.Caption = My.Resources.Resources.Scanner_dtchanges_act_BW
+        Me.tbtnRGB.Caption = My.Resources.Resources.Scanner_dtchanges_act_clr
+        Me.ttbarRed.Caption = My.Resources.Resources.Scanner_dtchanges_act_red
+        Me.ttbargreen.Caption = My.Resources.Resources.Scanner_dtchanges_act_green
+        Me.ttbarblue.Caption = My.Resources.Resources.Scanner_dtchanges_act_blue
+        Me.tbtnDespek.Caption = My.Resources.Resources.Scanner_dtchanges_act_despeck
+        Me.tbtnBorderRemoval.Caption = My.Resources.Resources.Scanner_dtchanges_act_rmvbrdr
+        Me.tbtnDilate.Caption = My.Resources.Resources.Scanner_dtchanges_act_dilate
+        Me.tbtnErode.Caption = My.Resources.Resources.Scanner_dtchanges_act_erode
+        Me.tbtnRemovePunchHole.Caption = My.Resources.Resources.Scanner_dtchanges_act_removepunchholes
+        Me.tbtnEdgeFillup.Caption = My.Resources.Resources.Scanner_dtchanges_act_edgefill
+        Me.tbtnApplytoAllEdgeFillup.Caption = My.Resources.Resources.Scanner_btnApplyToAll_Text
+        Me.tbtnSettingsEdgeFillup.Caption = "Edge fill settings"
+        Me.tbtnDeskewPg.Caption = My.Resources.Resources.Scanner_dtchanges_act_deskew
+        Me.tbtnCrop.Caption = My.Resources.Resources.Scanner_dtChanges_act_crop
+        Me.tbspnLeft.Caption = "Left"
+        Me.tbspnTop.Caption = "Top"
+        Me.tbspnWidth.Caption = "Width"
+        Me.tbspnHeight.Caption = "Height"
+        Me.tbtnapplycrop.Caption = "Apply crop"
+        Me.tbtnresetcrop.Caption = "Reset crop"
+        Me.tbtnclosecrop.Caption = My.Resources.Resources.ButtonCaptionClose
+        Me.tbtnApplytoallcrop.Caption = My.Resources.Resources.Scanner_btnApplyToAll_Text
+        Me.tbtnErase.Caption = My.Resources.Resources.Scanner_dtchanges_act_erase
+        Me.tbtnSelectionErase.Caption = "Erase selection"
+        Me.tbtnRedact.Caption = "Redact"
+        Me.tbtnHighlight.Caption = My.Resources.Resources.Scanner_dtchanges_act_highlight
+        Me.tbClrHigh.Caption = "Colour"
+        Me.tbtnStamp.Caption = "Stamp"
+        Me.tbtbZoneOCR.Caption = "Zone OCR"
+        Me.tbtnUndo.Caption = "Undo"
+        Me.BarEditItem3.Caption = "Changes"
+        Me.tbtnReset.Caption = "Reset"
+        Me.tbtnScanSettings.Caption = "Scan settings"
+        Me.tbtnProfilebasedfiling.Caption = "Profile based filing"
+        Me.tbtnregularfilling.Caption = "Regular filing"
+        Me.BarButtonItem57.Caption = "OCR language"
+        Me.tbtnFolderNew.Caption = "New folder"
+        Me.tbtnFolderRename.Caption = "Rename"
+        Me.tbtnFolderRefresh.Caption = "Refresh"
+        Me.tbtnFolderDelete.Caption = "Delete"
+        Me.popbtnDelpage.Caption = My.Resources.Resources.Scanner_dtchanges_act_delpg
+        Me.popDocDelete.Caption = My.Resources.Resources.Scanner_dtchanges_act_deldoc
+        Me.popbtndocMergeprev.Caption = My.Resources.Resources.Scanner_dtchanges_act_MrgPrev
+        Me.popbtndocMergNext.Caption = My.Resources.Resources.Scanner_dtchanges_act_mrgnxt
+        Me.poptbtnPaste.Caption = My.Resources.Resources.Scanner_Paste
+        Me.poptbtnSplit.Caption = My.Resources.Resources.Scanner_dtchanges_act_split
+        Me.poptbtncut.Caption = My.Resources.Resources.Scanner_Cut
+        Me.poptbtncopy.Caption = "Copy"
+        Me.popgreen.Caption = My.Resources.Resources.Scanner_dtchanges_act_green
+        Me.popyellow.Caption = "Yellow"
+        Me.ttbarzoomth.Edit = Me.RepositoryItemZoomTrackBar7
+        Me.ttbarzoompg.Edit = Me.RepositoryItemZoomTrackBar5
+        Me.ttbarGamma.Edit = Me.rptbGamma
+        Me.ttbarRed.Edit = Me.rptbred
+        Me.ttbargreen.Edit = Me.rptbgreen
+        Me.ttbarblue.Edit = Me.rptbblue
+        Me.tbClrHigh.Edit = Me.RepositoryItemColorEdit2
+        Me.tbspnLeft.Edit = Me.RepositoryItemSpinEditLeft
+        Me.tbspnTop.Edit = Me.RepositoryItemSpinEditTop
+        Me.tbspnWidth.Edit = Me.RepositoryItemSpinEditWidth
+        Me.tbspnHeight.Edit = Me.RepositoryItemSpinEditHeight
+        Me.BarEditItem3.Edit = Me.repLkupUndo
+        Me.btnMousewheel.ItemLinks.Add(Me.btnMouseWheelPageChanging)
+        Me.btnMousewheel.ItemLinks.Add(Me.btnMouseWheelPageScroll)
+        Me.btnMousewheel.ItemLinks.Add(Me.btnMouseWheelZoomChange)
+        ' the OCR language menu drops down from its button
+        Me.BarButtonItem57.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.DropDown
+        Me.BarButtonItem57.ActAsDropDown = True
+        Me.BarButtonItem57.DropDownControl = Me.popmnuOCRLang
         Me.trvLocation.Columns.AddRange(New DevExpress.XtraTreeList.Columns.TreeListColumn() {Me.Folder, Me.Path, Me.Notes, Me.SEID, Me.OWNERID, Me.ICONID})
         Me.Folder.FieldName = "FOLDER"
         Me.Folder.Caption = "Folder"
@@ -864,12 +900,45 @@ Partial Class frmgdpict_scanner
         Me.trvLocation.Dock = DockStyle.Fill
         Me.PropProfSim.Dock = DockStyle.Bottom
         Me.PropProfSim.Height = 260
-        Dim pnlFields As New FlowLayoutPanel With {.Dock = DockStyle.Top, .AutoSize = True, .FlowDirection = FlowDirection.LeftToRight}
-        pnlFields.Controls.AddRange(New Control() {Me.chkAutoDeskew, Me.chkSkpBlnkPg, Me.pnlSimpleScan, Me.pnlScanMode, Me.cmbPaperSize, Me.cmbQuality, Me.cmbScanMode, Me.Label9, Me.Label10, Me.Label11, Me.GroupControl2, Me.chkScanUI, Me.hypSimChngScan, Me.lblSimScannerName, Me.Label4, Me.grpFileDetails, Me.txtSimDesc, Me.Label2, Me.Label1, Me.barDockControlLeft, Me.barDockControlRight, Me.barDockControlBottom, Me.barDockControlTop, Me.btnScan, Me.grpAdvancedOptions, Me.btnAdvOpCls, Me.GroupControl5, Me.chkHdIndi, Me.GroupControl6, Me.Label15, Me.Label14, Me.Label13, Me.Label12, Me.Label16, Me.spnContrast, Me.spnBrig, Me.spnThres, Me.hypClearAll, Me.SplitterControl1, Me.SplitterControl2, Me.lbltree, Me.btnapplytoall, Me.pnlscanbuttons, Me.trvtop, Me.pnltree, Me.mruSrchFldr, Me.pnlapndpage, Me.LabelControl7, Me.pnlApndRd, Me.rdgApndPg, Me.spnApndPg, Me.mrusim_filename, Me.PopContlCntrUndo, Me.gdUndo, Me.Label3, Me.lkpSimSection, Me.btnSimImport, Me.chkDplx, Me.grpsimprofile, Me.Label19, Me.btnsimopt, Me.PopupControlContainer1, Me.StandaloneBarDockControl2, Me.test, Me.DvFilenameTemplate1, Me.DvFilenameTemplateListing1, Me.SplitterControlleft, Me.lblscanner_options, Me.hypSelScan_Options, Me.rdgfeeder, Me.pnlScannerinfo, Me.btnopenoptions, Me.lblJobName, Me.lblScannerName, Me.LabelControl10, Me.LabelControl8, Me.cmbFileFormat, Me.GroupControl1, Me.LabelControl6, Me.LabelControl1, Me.LabelControl2, Me.LabelControl3, Me.LabelControl4, Me.LabelControl5, Me.btnImportSel, Me.StandaloneBarDockControl3, Me.pnlbottom, Me.StandaloneBarDockControl1, Me.pnlMiddle, Me.chkOCR, Me.Label18, Me.spnBlnkPg})
+        ' the filing panel: the scan button and the job's options, the file's name, description and section, the
+        ' folder tree, the profile and the import buttons
+        Dim pnlFields As New Panel With {.Dock = DockStyle.Top, .Height = 248}
+        Dim place = Sub(c As Control, x As Integer, y As Integer, w As Integer, text As String)
+                        c.SetBounds(x, y, w, If(TypeOf c Is DevExpress.XtraEditors.SimpleButton, 26, 22))
+                        If text IsNot Nothing Then c.Text = text
+                        pnlFields.Controls.Add(c)
+                    End Sub
+        place(Me.btnScan, 8, 6, 90, My.Resources.Resources.Scanner_btnScan_Text1)
+        place(Me.lblSimScannerName, 106, 10, 206, Nothing)
+        place(Me.chkSkpBlnkPg, 8, 38, 140, "Skip blank pages")
+        place(Me.Label18, 150, 40, 70, My.Resources.Resources.Scan_PageSkipMsg)
+        place(Me.spnBlnkPg, 240, 38, 70, Nothing)
+        place(Me.chkAutoDeskew, 8, 62, 140, "Auto deskew")
+        place(Me.chkDplx, 150, 62, 140, "Duplex")
+        place(Me.chkOCR, 8, 86, 140, "OCR")
+        place(Me.chkScanUI, 150, 86, 160, "Show scanner dialog")
+        place(Me.cmbScanMode, 8, 112, 100, Nothing)
+        place(Me.cmbQuality, 110, 112, 110, Nothing)
+        place(Me.cmbPaperSize, 222, 112, 90, Nothing)
+        place(Me.Label1, 8, 142, 80, My.Resources.Resources.Scanner_txtSimFlNm_Text1)
+        place(Me.mrusim_filename, 90, 140, 222, Nothing)
+        place(Me.Label2, 8, 168, 80, "Description")
+        place(Me.txtSimDesc, 90, 166, 222, Nothing)
+        place(Me.Label3, 8, 194, 80, My.Resources.Resources.Section_Cap_Name)
+        place(Me.lkpSimSection, 90, 192, 222, Nothing)
+        place(Me.mruSrchFldr, 8, 220, 304, Nothing)
+        Me.Label18.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.None
+        Dim pnlImport As New Panel With {.Dock = DockStyle.Bottom, .Height = 36}
+        Me.btnSimImport.SetBounds(8, 5, 100, 26)
+        Me.btnSimImport.Text = My.Resources.Resources.Scanner_btnSimImport_Text1
+        Me.btnImportSel.SetBounds(116, 5, 150, 26)
+        Me.btnImportSel.Text = "Import selected"
+        pnlImport.Controls.AddRange(New Control() {Me.btnSimImport, Me.btnImportSel})
         Me.PanelLeft.Dock = DockStyle.Right
         Me.PanelLeft.Width = 320
         Me.PanelLeft.Controls.Add(Me.trvLocation)
         Me.PanelLeft.Controls.Add(Me.PropProfSim)
+        Me.PanelLeft.Controls.Add(pnlImport)
         Me.PanelLeft.Controls.Add(pnlFields)
         Me.sylaLin.Dock = DockStyle.Left
         Me.sylaLin.Width = 220
@@ -878,7 +947,8 @@ Partial Class frmgdpict_scanner
         Me.Controls.Add(Me.sylaLin)
         Me.Controls.Add(Me.PanelLeft)
         Me.Controls.Add(Me.RibbonControlScanner)
-        Me.ClientSize = New Size(1044, 754)
+        Me.ClientSize = New Size(1240, 940)
+        Me.StartPosition = FormStartPosition.CenterScreen
         Me.Name = "frmgdpict_scanner"
         Me.Text = "Scanner"
         Me.ResumeLayout(False)

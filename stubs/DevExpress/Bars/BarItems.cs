@@ -291,7 +291,17 @@ namespace DevExpress.XtraBars
             else { c.Text = value?.ToString(); c.TextChanged += (s, e) => EditValue = c.Text; }
             return h;
         }
-        internal override void UpdateView(ToolStripItem v) { v.Enabled = Enabled; v.Available = Visibility != BarItemVisibility.Never; v.ToolTipText = Caption; }
+        internal override void AddViews(ToolStripItemCollection target, BarItemLink link, bool menu)
+        {
+            // in a ribbon the editor shows its caption before it
+            if (!menu && Caption.Length > 0 && link?.Links?.Owner is DevExpress.XtraBars.Ribbon.RibbonPageGroup)
+            {
+                var l = new ToolStripLabel(Caption) { Tag = link };
+                views.Add(l); l.Disposed += (s, e) => views.Remove(l); target.Add(l); UpdateView(l);
+            }
+            base.AddViews(target, link, menu);
+        }
+        internal override void UpdateView(ToolStripItem v) { v.Enabled = Enabled; v.Available = Visibility != BarItemVisibility.Never; v.ToolTipText = Caption; if (v is ToolStripLabel) v.Text = Caption; }
     }
 
     public abstract class PopupControl : Component

@@ -110,7 +110,7 @@ namespace DevExpress.XtraBars.Ribbon
     public class RibbonControl : Control, ISupportInitialize, DevExpress.Utils.Menu.IDXMenuManager
     {
         readonly ToolStrip headers = new ToolStrip { GripStyle = ToolStripGripStyle.Hidden, Dock = DockStyle.Top, Stretch = true };
-        readonly ToolStrip content = new ToolStrip { GripStyle = ToolStripGripStyle.Hidden, Dock = DockStyle.Top, Stretch = true, AutoSize = false, ImageScalingSize = new Size(32, 32) };
+        readonly ToolStrip content = new ToolStrip { GripStyle = ToolStripGripStyle.Hidden, Dock = DockStyle.Top, Stretch = true, AutoSize = false, ImageScalingSize = new Size(32, 32), LayoutStyle = ToolStripLayoutStyle.Flow };
         RibbonPage selected; int init; ShowPageHeadersMode headerMode;
         public RibbonControl()
         {
@@ -122,6 +122,7 @@ namespace DevExpress.XtraBars.Ribbon
             ExpandCollapseItem = new BarButtonItem { Caption = "", Visibility = BarItemVisibility.Never };
             Manager.ItemClick += (s, e) => ItemClick?.Invoke(this, e);
             content.Resize += (s, e) => FitHeight();
+            content.Layout += (s, e) => FitHeight();
             headers.VisibleChanged += (s, e) => FitHeight();
             Rebuild();
         }
@@ -189,8 +190,16 @@ namespace DevExpress.XtraBars.Ribbon
         }
         void FitHeight()
         {
-            int h = 25;
-            foreach (ToolStripItem i in content.Items) if (i.Available) h = Math.Max(h, i.GetPreferredSize(Size.Empty).Height + 6);
+            // the commands wrap onto more rows where one row does not hold them (a ribbon's groups all stay in reach)
+            int h = 25, x = 0, row = 0, rows = 0, w = Math.Max(content.Width - content.Padding.Horizontal, 1);
+            foreach (ToolStripItem i in content.Items)
+            {
+                if (!i.Available) continue;
+                var s = i.GetPreferredSize(Size.Empty);
+                if (x > 0 && x + s.Width + i.Margin.Horizontal > w) { rows += row; x = 0; row = 0; }
+                x += s.Width + i.Margin.Horizontal; row = Math.Max(row, s.Height + i.Margin.Vertical);
+            }
+            h = Math.Max(h, rows + row + content.Padding.Vertical + 4);
             if (content.Height != h) content.Height = h;
             Height = (headers.Visible ? headers.PreferredSize.Height : 0) + h;
         }
