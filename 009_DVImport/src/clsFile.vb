@@ -50,18 +50,18 @@ Public Class clsFile
                 Dim drDest() As DataRow = If(ds.Tables.Contains("DESTINATIONFOLDER"), ds.Tables("DESTINATIONFOLDER").Select("FOLDERID = '" & strDest.Replace("'", "''") & "'"), New DataRow() {})
                 Dim strName As String = db.storeProcedureScalar("DBO.FILEMAXNAME", New ArrayList From {"FNAME", "FID"}, New ArrayList From {drFile("FILENAME").ToString, strFolder}).ToString
                 Dim arrNames As New ArrayList From {"FID", "FNAME", "FDESC", "FSIZE", "UID", "VERNOTE", "NOTES", "SECTIONID", "PROFILEID",
-                    "FLAGID", "SEID", "ATID", "PROPERTYIDS", "PROPERTYVALS", "DOCUMENT", "FILEID"}
+                    "FLAGID", "SEID", "ATID", "PROPERTYIDS", "PROPERTYVALS", "DOCUMENT", "FILEID", "THUMBNAIL", "PAGECOUNT", "OCRFLAG"}
                 Dim arrValues As New ArrayList From {strFolder, strName, drFile("FILEDESC"), New FileInfo(drFile("SFILEPATH").ToString).Length, strUserId,
                     drFile("VERSIONNOTE"), drFile("NOTES"), drFile("SECTIONID"), drFile("PROFID"),
                     If(IsDBNull(drFile("FLAGID")) OrElse CInt(drFile("FLAGID")) < 0, DBNull.Value, drFile("FLAGID")),
                     If(drDest.Length > 0, drDest(0)("SECURITYID"), DBNull.Value), If(drDest.Length > 0, drDest(0)("AUDITID"), DBNull.Value),
-                    strPropIds, strPropVals, File.ReadAllBytes(drFile("SFILEPATH").ToString), DBNull.Value}
+                    strPropIds, strPropVals, File.ReadAllBytes(drFile("SFILEPATH").ToString), DBNull.Value, Column(drFile, "THUMBNAIL"), Column(drFile, "PAGECOUNT"), Column(drFile, "OCR_FLAG")}
                 Dim arrDirections As New ArrayList
                 Dim arrTypes As New ArrayList
                 Dim arrSizes As New ArrayList
                 For i As Integer = 0 To arrNames.Count - 1
                     arrDirections.Add(If(arrNames(i) = "FILEID", 2, 1))
-                    arrTypes.Add(If(arrNames(i) = "DOCUMENT", SqlDbType.VarBinary, If(arrNames(i) = "FSIZE", SqlDbType.BigInt, SqlDbType.NVarChar)))
+                    arrTypes.Add(If(arrNames(i) = "DOCUMENT" OrElse arrNames(i) = "THUMBNAIL", SqlDbType.VarBinary, If(arrNames(i) = "FSIZE", SqlDbType.BigInt, SqlDbType.NVarChar)))
                     arrSizes.Add(If(arrNames(i) = "FILEID", 10, -1))
                 Next
                 Dim arrOutput As New ArrayList
@@ -73,6 +73,11 @@ Public Class clsFile
             End Try
         Next
     End Sub
+
+    ''' <summary>A column of the import list's row where its table has it (the thumbnail, page count and OCR flag a scan gives).</summary>
+    Private Shared Function Column(ByVal dr As DataRow, ByVal strName As String) As Object
+        Return If(dr.Table.Columns.Contains(strName), dr(strName), DBNull.Value)
+    End Function
 
     ''' <summary>The folder path (names, '\'-separated) under the destination folder, made where missing; its id.</summary>
     Private Shared Function MakeFolder(ByVal db As clsSQLDBOperation, ByVal strPath As String, ByVal strDest As String, ByVal profId As Object) As String

@@ -356,12 +356,19 @@ Partial Public Class frmgdpict_scanner
             PropProfSim.ObjDB = objdb
             PropProfSim.createDSFl_prof()
             If dtADR.Columns.Count = 0 Then createTableADR()
+            ' the size of the thumbnails the import stores with each document
+            If DVImport.MainModule.WT = 0 Then DVImport.MainModule.WT = 170 : DVImport.MainModule.HT = 220
             ' the changes made to pages (the undo list): each one's step, action, view, snapshot and page file before it
             If dtChanges.Columns.Count = 0 Then
                 dtChanges.Columns.Add("PKID", GetType(Integer)) : dtChanges.Columns.Add("ACTIONID", GetType(Integer)) : dtChanges.Columns.Add("VIEWMODE", GetType(Integer))
                 dtChanges.Columns.Add("DSNAME") : dtChanges.Columns.Add("UNDOFLAG", GetType(Integer)) : dtChanges.Columns.Add("CURRENT_PAGENAME")
                 dtChanges.Columns.Add("PAGEID", GetType(Integer)) : dtChanges.Columns.Add("ACTION NAME")
             End If
+            ' the undo list shows the changes not undone by their action's name
+            dtChanges.DefaultView.RowFilter = "UNDOFLAG=0"
+            repLkupUndo.DataSource = dtChanges.DefaultView : repLkupUndo.DisplayMember = "ACTION NAME" : repLkupUndo.ValueMember = "PKID"
+            RepoGridLookUp_Undo.DataSource = dtChanges.DefaultView : RepoGridLookUp_Undo.DisplayMember = "ACTION NAME" : RepoGridLookUp_Undo.ValueMember = "PKID"
+            gdUndo.DataSource = dtChanges.DefaultView
             AddComboItems()
             FillScanJobs()
             If dsScan_Setting.Tables(0).Rows.Count > 0 Then
@@ -399,12 +406,14 @@ Partial Public Class frmgdpict_scanner
     ''' An image tool of the ribbon: in page view on the page shown, in the thumbnails on the selected pages. Each page is
     ''' changed by the GdPicture call, saved as the page's next file (ShowPageAfterChanges) and its thumbnail redrawn.
     ''' </summary>
-    Private Sub EditPages(ByVal tool As Func(Of Integer, GdPicture10.GdPictureStatus))
+    Private Sub EditPages(ByVal tool As Func(Of Integer, GdPicture10.GdPictureStatus), Optional ByVal name As String = "")
         Try
             WaitCursor()
             Dim ids As New ArrayList
+            pkChangeid += 1
             If tbtnPageView.Checked Then
                 If Main_image_id = 0 Then Exit Sub
+                AddChange(ActionId.CleanUP, name, iCurrtentPageID, strCurrentfilename)
                 tool(Main_image_id)
                 GdViewer1.DisplayFromGdPictureImage(Main_image_id)
                 ShowPageAfterChanges()
@@ -415,6 +424,7 @@ Partial Public Class frmgdpict_scanner
                     iCurrtentPageID = p.PageId
                     Main_image_id = oGdPictureImaging.CreateGdPictureImageFromFile(p.FileName)
                     If Main_image_id = 0 Then Continue For
+                    AddChange(ActionId.CleanUP, name, p.PageId, p.FileName)
                     tool(Main_image_id)
                     ShowPageAfterChanges()
                     oGdPictureImaging.ReleaseGdPictureImage(Main_image_id)
@@ -434,19 +444,19 @@ Partial Public Class frmgdpict_scanner
     End Sub
 
     Private Sub tbtnNegate_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnNegate.ItemClick
-        EditPages(AddressOf oGdPictureImaging.FxNegative)
+        EditPages(AddressOf oGdPictureImaging.FxNegative, My.Resources.Scanner_dtChanges_act_negate)
     End Sub
 
     Private Sub tbtnGrayS_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnGrayS.ItemClick
-        EditPages(AddressOf oGdPictureImaging.ConvertTo8BppGrayScale)
+        EditPages(AddressOf oGdPictureImaging.ConvertTo8BppGrayScale, My.Resources.Scanner_dtchanges_act_gray)
     End Sub
 
     Private Sub tbtnBnW_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnBnW.ItemClick
-        EditPages(AddressOf oGdPictureImaging.ConvertTo1Bpp)
+        EditPages(AddressOf oGdPictureImaging.ConvertTo1Bpp, My.Resources.Scanner_dtchanges_act_BW)
     End Sub
 
     Private Sub tbtnDeskew_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnDeskew.ItemClick, tbtnDeskewPg.ItemClick
-        EditPages(AddressOf oGdPictureImaging.AutoDeskew)
+        EditPages(AddressOf oGdPictureImaging.AutoDeskew, My.Resources.Scanner_dtchanges_act_deskew)
     End Sub
 
     ''' <summary>The page view's zoom: actual size, fit to the width, the height or the whole page.</summary>
@@ -524,5 +534,342 @@ Partial Public Class frmgdpict_scanner
         sylaLin.MergeDocument(If(e.Item Is tbtnMrgPrev OrElse e.Item Is popbtndocMergeprev, DVImageViewer.DVViewer.MergeTo.MovePrevious, DVImageViewer.DVViewer.MergeTo.MoveNext))
         sylaLin.DeleteAllEmptyDocument()
         enable_Disable_Import(0)
+    End Sub
+End Class
+
+Partial Public Class frmgdpict_scanner
+    ''' <summary>A change row of the undo list: the step, what was done, the page and its file before the change.</summary>
+    Private Sub AddChange(ByVal action As ActionId, ByVal name As String, ByVal pageId As Integer, ByVal fileBefore As String)
+        Dim dr As DataRow = dtChanges.NewRow()
+        dr("PKID") = pkChangeid : dr("ACTIONID") = action : dr("VIEWMODE") = If(tbtnPageView.Checked, 1, 0)
+        dr("DSNAME") = "Scannerxml_" & dscounter & ".xml" : dr("UNDOFLAG") = 0
+        dr("CURRENT_PAGENAME") = fileBefore : dr("PAGEID") = pageId : dr("ACTION NAME") = name
+        dtChanges.Rows.Add(dr)
+        tbtnUndo.Enabled = True
+    End Sub
+
+    ''' <summary>The last step not yet undone is undone: each of its pages gets back the file it had before.</summary>
+    Private Function UndoLast() As Boolean
+        Dim open() As DataRow = dtChanges.Select("UNDOFLAG=0", "PKID DESC")
+        If open.Length = 0 Then Return False
+        Dim ids As New ArrayList
+        For Each dr As DataRow In dtChanges.Select("UNDOFLAG=0 AND PKID=" & CInt(open(0)("PKID")), "PAGEID")
+            Dim page As DataRow = dsscan.Tables("CHILD").Rows.Find(dr("PAGEID"))
+            If page IsNot Nothing Then
+                page("FILENAME") = dr("CURRENT_PAGENAME")
+                If Not ids.Contains(CInt(dr("PAGEID"))) Then ids.Add(CInt(dr("PAGEID")))
+            End If
+            dr("UNDOFLAG") = 1
+        Next
+        dsscan.Tables("CHILD").AcceptChanges()
+        sylaLin.UpdateImage(ids)
+        If tbtnPageView.Checked AndAlso ids.Contains(iCurrtentPageID) Then
+            strCurrentfilename = CStr(dsscan.Tables("CHILD").Rows.Find(iCurrtentPageID)("FILENAME"))
+            If Main_image_id <> 0 Then oGdPictureImaging.ReleaseGdPictureImage(Main_image_id)
+            Main_image_id = oGdPictureImaging.CreateGdPictureImageFromFile(strCurrentfilename)
+            GdViewer1.DisplayFromGdPictureImage(Main_image_id)
+        End If
+        blnundoaction = True
+        tbtnUndo.Enabled = dtChanges.Select("UNDOFLAG=0").Length > 0
+        Return True
+    End Function
+
+    ''' <summary>Every step from the one picked in the undo list on is undone.</summary>
+    Private Sub UndoTo(ByVal pkid As Object)
+        If pkid Is Nothing OrElse IsDBNull(pkid) OrElse CStr(pkid) = "" Then Exit Sub
+        While dtChanges.Select("UNDOFLAG=0 AND PKID>=" & CInt(pkid)).Length > 0 AndAlso UndoLast()
+        End While
+    End Sub
+
+    Private Sub tbtnUndo_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnUndo.ItemClick
+        UndoLast()
+    End Sub
+
+    ''' <summary>Reset: every change of the batch undone and the trackers set back.</summary>
+    Private Sub tbtnReset_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnReset.ItemClick
+        While UndoLast()
+        End While
+        ResetTrackers()
+    End Sub
+
+    Private Sub repLkupUndo_EditValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles repLkupUndo.EditValueChanged, RepoGridLookUp_Undo.EditValueChanged
+        UndoTo(CType(sender, DevExpress.XtraEditors.BaseEdit).EditValue)
+    End Sub
+
+    Private Sub gvUndo_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles gvUndo.MouseUp, RepositoryItemGridLookUpEdit1View.MouseUp
+        Dim gv As DevExpress.XtraGrid.Views.Grid.GridView = CType(sender, DevExpress.XtraGrid.Views.Grid.GridView)
+        If gv.FocusedRowHandle >= 0 Then UndoTo(gv.GetRowCellValue(gv.FocusedRowHandle, "PKID"))
+    End Sub
+
+    ' ---- the page tools ----
+    Private Sub tbtnDespek_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnDespek.ItemClick
+        EditPages(AddressOf oGdPictureImaging.FxDespeckle, My.Resources.Scanner_dtchanges_act_despeck)
+    End Sub
+
+    Private Sub tbtnDilate_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnDilate.ItemClick
+        EditPages(AddressOf oGdPictureImaging.FxDilate8, My.Resources.Scanner_dtchanges_act_dilate)
+    End Sub
+
+    Private Sub tbtnErode_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnErode.ItemClick
+        EditPages(AddressOf oGdPictureImaging.FxErode8, My.Resources.Scanner_dtchanges_act_erode)
+    End Sub
+
+    Private Sub tbtnBorderRemoval_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnBorderRemoval.ItemClick
+        EditPages(AddressOf oGdPictureImaging.DeleteBlackBorders, My.Resources.Scanner_dtchanges_act_rmvbrdr)
+    End Sub
+
+    ''' <summary>The brightness, contrast, gamma and colour trackers on the page shown (from its file), kept as its next file when saved.</summary>
+    Private Sub ApplyTrackers(ByVal blnSave As Boolean)
+        If blnupdatingTracker OrElse Not tbtnPageView.Checked OrElse String.IsNullOrEmpty(strCurrentfilename) Then Exit Sub
+        Dim v = Function(item As DevExpress.XtraBars.BarEditItem) CInt(Val(item.EditValue & ""))
+        If {ttbarbrightness, ttBarContrast, ttbarGamma, ttbarRed, ttbargreen, ttbarblue}.All(Function(i) v(i) = 0) Then Exit Sub
+        Dim id As Integer = oGdPictureImaging.CreateGdPictureImageFromFile(strCurrentfilename)
+        If id = 0 Then Exit Sub
+        If v(ttbarbrightness) <> 0 Then oGdPictureImaging.SetBrightness(id, v(ttbarbrightness))
+        If v(ttBarContrast) <> 0 Then oGdPictureImaging.SetContrast(id, v(ttBarContrast))
+        If v(ttbarGamma) <> 0 Then oGdPictureImaging.SetGammaCorrection(id, 100 + v(ttbarGamma))
+        If v(ttbarRed) <> 0 OrElse v(ttbargreen) <> 0 OrElse v(ttbarblue) <> 0 Then oGdPictureImaging.AdjustRGB(id, v(ttbarRed), v(ttbargreen), v(ttbarblue))
+        If Main_image_id <> 0 Then oGdPictureImaging.ReleaseGdPictureImage(Main_image_id)
+        Main_image_id = id
+        GdViewer1.DisplayFromGdPictureImage(id)
+        If blnSave Then
+            pkChangeid += 1
+            AddChange(ActionId.CleanUP, My.Resources.Scanner_dtchanges_act_Bright, iCurrtentPageID, strCurrentfilename)
+            ShowPageAfterChanges()
+            sylaLin.UpdateImage(New ArrayList From {iCurrtentPageID})
+            SetBlns()
+            ResetTrackers()
+        End If
+    End Sub
+
+    Private Sub rptbTrackers_EditValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles rptbBrightness.EditValueChanged, rptbContrast.EditValueChanged, rptbGamma.EditValueChanged, rptbred.EditValueChanged, rptbgreen.EditValueChanged, rptbblue.EditValueChanged
+        If blnupdatingTracker Then Exit Sub
+        Dim r As Object = RepoOf(sender)
+        Dim item As DevExpress.XtraBars.BarEditItem = If(r Is rptbBrightness, ttbarbrightness, If(r Is rptbContrast, ttBarContrast, If(r Is rptbGamma, ttbarGamma, If(r Is rptbred, ttbarRed, If(r Is rptbgreen, ttbargreen, ttbarblue)))))
+        If TypeOf sender Is DevExpress.XtraEditors.BaseEdit Then item.EditValue = CType(sender, DevExpress.XtraEditors.BaseEdit).EditValue
+        ApplyTrackers(False)
+    End Sub
+
+    Private Sub rptbTrackers_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles rptbBrightness.Validating, rptbContrast.Validating, rptbGamma.Validating, rptbred.Validating, rptbgreen.Validating, rptbblue.Validating
+        ApplyTrackers(True)
+    End Sub
+
+    Private Sub ttbarTrackers_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles ttbarbrightness.ItemClick, ttBarContrast.ItemClick, ttbarGamma.ItemClick, tbtnRGB.ItemClick
+        ApplyTrackers(True)
+    End Sub
+
+    ''' <summary>The repository item (editor settings) of the editor that raised an event.</summary>
+    Private Shared Function RepoOf(ByVal sender As Object) As Object
+        Return If(TypeOf sender Is DevExpress.XtraEditors.BaseEdit, CType(sender, DevExpress.XtraEditors.BaseEdit).Properties, sender)
+    End Function
+
+    ' ---- the tools that take an area of the page shown: crop, erase, highlight, stamp, redaction, zone OCR ----
+    Private Sub AreaTool(ByVal item As DevExpress.XtraBars.BarItem)
+        blnerase = item Is tbtnErase AndAlso Not blnerase
+        blnhighlight = item Is tbtnHighlight AndAlso Not blnhighlight
+        blnstamp = item Is tbtnStamp AndAlso Not blnstamp
+        blnZoneOCR = item Is tbtbZoneOCR AndAlso Not blnZoneOCR
+        If blnhighlight AndAlso clr.IsEmpty Then clr = Color.FromArgb(100, Color.Yellow.R, Color.Yellow.G, Color.Yellow.B)
+        GdViewer1.ClearRect()
+        GdViewer1.MouseMode = If(blnerase OrElse blnhighlight OrElse blnstamp OrElse blnZoneOCR OrElse item Is tbtnCrop, GdPicture10.ViewerMouseMode.MouseModeAreaSelection, GdPicture10.ViewerMouseMode.MouseModeDefault)
+    End Sub
+
+    Private Sub tbtnAreaTools_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnErase.ItemClick, tbtnHighlight.ItemClick, tbtnStamp.ItemClick, tbtbZoneOCR.ItemClick, tbtnCrop.ItemClick
+        AreaTool(e.Item)
+        If e.Item Is tbtnCrop Then BarCrop.Visible = True
+    End Sub
+
+    ''' <summary>The page shown changed in the area (document pixels) and kept as its next file.</summary>
+    Private Sub EditArea(ByVal name As String, ByVal edit As Action(Of Integer, Integer, Integer, Integer))
+        Dim l, t, w, h As Integer
+        GdViewer1.GetRectCoordinatesOnDocument(l, t, w, h)
+        If Main_image_id = 0 OrElse w <= 0 OrElse h <= 0 Then Exit Sub
+        pkChangeid += 1
+        AddChange(ActionId.CleanUP, name, iCurrtentPageID, strCurrentfilename)
+        edit(l, t, w, h)
+        GdViewer1.ClearRect()
+        GdViewer1.DisplayFromGdPictureImage(Main_image_id)
+        ShowPageAfterChanges()
+        sylaLin.UpdateImage(New ArrayList From {iCurrtentPageID})
+        SetBlns()
+    End Sub
+
+    Private Sub tbtnapplycrop_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnapplycrop.ItemClick
+        EditArea(My.Resources.Scanner_dtChanges_act_crop, Sub(l, t, w, h) oGdPictureImaging.Crop(Main_image_id, l, t, w, h))
+    End Sub
+
+    Private Sub tbtnresetcrop_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnresetcrop.ItemClick
+        GdViewer1.ClearRect()
+        For Each item As DevExpress.XtraBars.BarEditItem In {tbspnLeft, tbspnTop, tbspnWidth, tbspnHeight}
+            item.EditValue = 0
+        Next
+    End Sub
+
+    Private Sub tbtnclosecrop_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnclosecrop.ItemClick
+        GdViewer1.ClearRect()
+        GdViewer1.MouseMode = GdPicture10.ViewerMouseMode.MouseModeDefault
+        BarCrop.Visible = False
+    End Sub
+
+    ''' <summary>The crop area typed in the spin boxes shown on the page.</summary>
+    Private Sub RepositoryItemSpinEditCrop_EditValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles RepositoryItemSpinEditLeft.EditValueChanged, RepositoryItemSpinEditTop.EditValueChanged, RepositoryItemSpinEditWidth.EditValueChanged, RepositoryItemSpinEditHeight.EditValueChanged
+        Dim r As Object = RepoOf(sender)
+        Dim item As DevExpress.XtraBars.BarEditItem = If(r Is RepositoryItemSpinEditLeft, tbspnLeft, If(r Is RepositoryItemSpinEditTop, tbspnTop, If(r Is RepositoryItemSpinEditWidth, tbspnWidth, tbspnHeight)))
+        If TypeOf sender Is DevExpress.XtraEditors.BaseEdit Then item.EditValue = CType(sender, DevExpress.XtraEditors.BaseEdit).EditValue
+        GdViewer1.SetRectCoordinatesOnDocument(CInt(Val(tbspnLeft.EditValue & "")), CInt(Val(tbspnTop.EditValue & "")), CInt(Val(tbspnWidth.EditValue & "")), CInt(Val(tbspnHeight.EditValue & "")))
+    End Sub
+
+    ''' <summary>Erase the area selected now (white).</summary>
+    Private Sub tbtnSelectionErase_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnSelectionErase.ItemClick
+        EditArea(My.Resources.Scanner_dtchanges_act_erase, Sub(l, t, w, h) oGdPictureImaging.DrawFilledRectangle(Main_image_id, l, t, w, h, Color.White, False))
+    End Sub
+
+    Private Sub GdViewer1_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles GdViewer1.MouseDown
+        x1 = e.X : y1 = e.Y
+    End Sub
+
+    ''' <summary>The area drawn is taken by the tool in use: erased, highlighted, stamped, redacted, read by OCR, or shown in the crop boxes.</summary>
+    Private Sub GdViewer1_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles GdViewer1.MouseUp
+        Try
+            Dim l, t, w, h As Integer
+            GdViewer1.GetRectCoordinatesOnDocument(l, t, w, h)
+            If w <= 0 OrElse h <= 0 Then Exit Sub
+            If blnerase Then
+                EditArea(My.Resources.Scanner_dtchanges_act_erase, Sub(a, b, c, d) oGdPictureImaging.DrawFilledRectangle(Main_image_id, a, b, c, d, Color.White, False))
+            ElseIf blnhighlight Then
+                EditArea(My.Resources.Scanner_dtchanges_act_highlight, Sub(a, b, c, d) oGdPictureImaging.DrawFilledRectangle(Main_image_id, a, b, c, d, clr, False))
+            ElseIf blnredact Then
+                EditArea("Redact", Sub(a, b, c, d) oGdPictureImaging.DrawFilledRectangle(Main_image_id, a, b, c, d, Color.Black, False))
+            ElseIf blnstamp Then
+                EditArea("Stamp", Sub(a, b, c, d) oGdPictureImaging.DrawText(Main_image_id, DVImport.MainModule.strUserName & " " & Date.Now.ToString("g", Cl_En), a, b, Math.Max(12, d \ 2), FontStyle.Bold, Color.Red, "DejaVu Sans", True))
+            ElseIf blnZoneOCR Then
+                oGdPictureImaging.SetROI(l, t, w, h)
+                ocrtext = oGdPictureImaging.OCRTesseractDoOCR(Main_image_id, If(String.IsNullOrEmpty(ocrLang), "eng", ocrLang), Application.StartupPath & "\OCR", "")
+                oGdPictureImaging.SetROI(0, 0, 0, 0)
+                If TypeOf focusedcontrol Is Control Then CType(focusedcontrol, Control).Text = ocrtext
+            ElseIf GdViewer1.MouseMode = GdPicture10.ViewerMouseMode.MouseModeAreaSelection Then
+                blnupdatingTracker = True
+                tbspnLeft.EditValue = l : tbspnTop.EditValue = t : tbspnWidth.EditValue = w : tbspnHeight.EditValue = h
+                blnupdatingTracker = False
+            End If
+        Catch ex As Exception
+            GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
+        End Try
+    End Sub
+
+    ''' <summary>A double click on the page goes back to the thumbnails.</summary>
+    Private Sub GdViewer1_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles GdViewer1.DoubleClick
+        If Not (blnerase OrElse blnhighlight OrElse blnstamp OrElse blnZoneOCR OrElse blnredact) Then tbtnThumbnail.Checked = True
+    End Sub
+
+    ''' <summary>The page view's keys: previous/next page, first/last page, Escape leaves the area tool.</summary>
+    Private Sub GdViewer1_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles GdViewer1.KeyUp
+        Select Case e.KeyCode
+            Case Keys.PageUp, Keys.Left : tbtnPrevPg.PerformClick()
+            Case Keys.PageDown, Keys.Right : tbtnNextPg.PerformClick()
+            Case Keys.Home : tbtnFirstPg.PerformClick()
+            Case Keys.End : tbtnLastPg.PerformClick()
+            Case Keys.Escape : AreaTool(Nothing)
+        End Select
+    End Sub
+
+    Private Sub tbClrHigh_EditValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles tbClrHigh.EditValueChanged
+        If TypeOf tbClrHigh.EditValue Is Color Then clr = Color.FromArgb(100, CType(tbClrHigh.EditValue, Color))
+    End Sub
+
+    ' ---- the documents: cut, copy, paste, split, the page view's delete ----
+    Private Function NewDocId() As Integer
+        Dim n As Integer = 0
+        For Each r As DataRow In dsscan.Tables("MASTER").Rows
+            n = Math.Max(n, CInt(r("DOCID")))
+        Next
+        Return n + 1
+    End Function
+
+    Private Sub tbtnCut_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnCut.ItemClick, poptbtncut.ItemClick
+        sylaLin.PerformCutCopyOperation(DVImageViewer.DVViewer.CutCopyPasteOperationMode.Cut)
+        tbtnPaste.Enabled = True
+    End Sub
+
+    Private Sub tbtnCopy_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnCopy.ItemClick, poptbtncopy.ItemClick
+        sylaLin.PerformCutCopyOperation(DVImageViewer.DVViewer.CutCopyPasteOperationMode.Copy)
+        tbtnPaste.Enabled = True
+    End Sub
+
+    Private Sub tbtnPaste_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnPaste.ItemClick, poptbtnPaste.ItemClick
+        Dim id As Integer = NewDocId()
+        sylaLin.PerformPasteOperation(id, My.Resources.Scanner_bstDoc_Caption & " " & id)
+        sylaLin.DeleteAllEmptyDocument()
+        enable_Disable_Import(0)
+    End Sub
+
+    ''' <summary>The focused document split at the selected page: that page and the ones after it make a new document.</summary>
+    Private Sub tbtnSplit_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnSplit.ItemClick, poptbtnSplit.ItemClick, tbtnSplitPgView.ItemClick
+        Dim id As Integer = NewDocId()
+        sylaLin.SplitDocumentFromSelectedPage(id, My.Resources.Scanner_bstDoc_Caption & " " & id)
+        enable_Disable_Import(0)
+    End Sub
+
+    ''' <summary>Page view's delete: the page shown goes; the view shows the next page, or the thumbnails when none is left.</summary>
+    Private Sub tbtnPgViewDelPg_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnPgViewDelPg.ItemClick
+        sylaLin.DeletePages(New ArrayList From {iCurrtentPageID})
+        sylaLin.DeleteAllEmptyDocument()
+        enable_Disable_Import(0)
+        If dsscan.Tables("CHILD").Rows.Count = 0 OrElse sylaLin.GetFocusedPageInfo Is Nothing Then
+            tbtnThumbnail.Checked = True
+        Else
+            tbtnPageView_CheckedChanged(sender, e)
+        End If
+    End Sub
+
+    ' ---- the filing panel ----
+    ''' <summary>The name typed is the selected document's file name (as the description and section are taken).</summary>
+    Private Sub mrusim_filename_EditValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles mrusim_filename.EditValueChanged
+        Dim docs As ArrayList = sylaLin.GetSelectedDocInfo()
+        If docs Is Nothing OrElse docs.Count = 0 OrElse mrusim_filename.Text.Trim = "" Then Exit Sub
+        Dim ofile As DVImageViewer.DVViewer.DocDetails = CType(docs(0), DVImageViewer.DVViewer.DocDetails)
+        Dim name As String = GalbeRio.ModMain.RemoveUnreadablechrs(mrusim_filename.Text.Trim)
+        PropProfSim.setFiledetailsprofiledata(ofile.DocId, name, strfolderid, lkpSimSection.EditValue, GalbeRio.ModMain.RemoveUnreadablechrs(txtSimDesc.Text.Trim), "", ProfileProperty.ProfileProperty.OCRProf.FromImport, "", -1, "", getExtension, False, False, True)
+        sylaLin.UpdateDocumentName(ofile.DocId, name)
+    End Sub
+
+    Private Sub txtSimDesc_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles txtSimDesc.GotFocus
+        If blnZoneOCR Then focusedcontrol = sender
+    End Sub
+
+    ''' <summary>The blank-page threshold counts only while blank pages are skipped.</summary>
+    Private Sub chkSkpBlnkPg_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkSkpBlnkPg.CheckedChanged
+        spnBlnkPg.Enabled = chkSkpBlnkPg.Checked
+    End Sub
+
+    ''' <summary>The scanner's own dialog shows its own progress: the hide-indicators box counts only without it.</summary>
+    Private Sub chkScanUI_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkScanUI.CheckedChanged
+        chkHdIndi.Enabled = Not chkScanUI.Checked
+    End Sub
+
+    ''' <summary>The threshold is for black-and-white scans only.</summary>
+    Private Sub cmbScanMode_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cmbScanMode.SelectedIndexChanged
+        spnThres.Enabled = CStr(cmbScanMode.SelectedItem & "") = My.Resources.Scanner_ScanMode_BW
+    End Sub
+
+    ''' <summary>The zoom trackers: the page view's zoom (percent) and the thumbnails' size.</summary>
+    Private Sub RepositoryItemZoomTrackBar_EditValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles RepositoryItemZoomTrackBar5.EditValueChanged, RepositoryItemZoomTrackBar7.EditValueChanged
+        Dim v As Integer = CInt(Val(CType(sender, DevExpress.XtraEditors.BaseEdit).EditValue & ""))
+        If RepoOf(sender) Is RepositoryItemZoomTrackBar5 Then
+            If v > 0 Then GdViewer1.Zoom = v / 100.0
+        ElseIf v > 0 Then
+            sylaLin.ZoomImage(v)
+        End If
+    End Sub
+
+    ''' <summary>On closing: the window's size and place kept for the next start, the page shown released.</summary>
+    Private Sub frmgdpict_scanner_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+        Try
+            MainModule.ScannerSize = Me.Width & "," & Me.Height & "," & Me.Left & "," & Me.Top & "," & If(Me.WindowState = FormWindowState.Maximized, 1, 0)
+            If Main_image_id <> 0 Then oGdPictureImaging.ReleaseGdPictureImage(Main_image_id)
+            Main_image_id = 0
+        Catch ex As Exception
+            GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
+        End Try
     End Sub
 End Class

@@ -314,7 +314,7 @@ Partial Public Class frmgdpict_scanner
                         End If
                     End If
                     Dim intPageCount As Integer = 0
-                    ' For non-PDF files the page count stays 0. A missing thumbnail is stored as
+                    ' The page count is the PDF's pages or the image's frames. A missing thumbnail is stored as
                     ' DBNull.
                     Dim tmp() As Byte = CreateThumbnail_PDFXEditor(strScanFolderName & drw("FILENAMEPATH").ToString, WT, HT, intPageCount)
                     If tmp IsNot Nothing Then
@@ -379,6 +379,10 @@ Partial Public Class frmgdpict_scanner
             ElseIf Imgext.Contains(IO.Path.GetExtension(path).ToUpper.ToString()) Then
                 ixcInst = m_Inst.GetExtension("IXC")
                 result = CreateThumbnail_PDFX(VariantType.Null, WT, HT, 30, path)
+                ' an image file's pages: the frames of a TIFF, else one
+                Dim id As Integer = oGdPictureImaging.CreateGdPictureImageFromFile(path)
+                If id <> 0 Then intPageCount = If(IO.Path.GetExtension(path).ToUpper(Cl_En).StartsWith(".TIF"), oGdPictureImaging.TiffGetPageCount(id), 1)
+                oGdPictureImaging.ReleaseGdPictureImage(id)
             End If
 
 

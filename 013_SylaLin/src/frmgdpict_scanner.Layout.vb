@@ -865,6 +865,12 @@ Partial Class frmgdpict_scanner
         Me.popgreen.Caption = My.Resources.Resources.Scanner_dtchanges_act_green
         Me.popyellow.Caption = "Yellow"
         Me.ttbarzoomth.Edit = Me.RepositoryItemZoomTrackBar7
+        For Each tb As DevExpress.XtraEditors.Repository.RepositoryItemTrackBar In {Me.rptbBrightness, Me.rptbContrast, Me.rptbGamma, Me.rptbred, Me.rptbgreen, Me.rptbblue}
+            tb.Minimum = -100 : tb.Maximum = 100
+        Next
+        Me.RepositoryItemZoomTrackBar5.Minimum = 10 : Me.RepositoryItemZoomTrackBar5.Maximum = 400
+        Me.RepositoryItemZoomTrackBar7.Minimum = 1 : Me.RepositoryItemZoomTrackBar7.Maximum = 10
+        Me.tbstBlbkPg.Visibility = DevExpress.XtraBars.BarItemVisibility.Never
         Me.ttbarzoompg.Edit = Me.RepositoryItemZoomTrackBar5
         Me.ttbarGamma.Edit = Me.rptbGamma
         Me.ttbarRed.Edit = Me.rptbred

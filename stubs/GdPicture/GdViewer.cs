@@ -233,6 +233,8 @@ namespace GdPicture10
             Redraw();
         }
 
+        public void SetRectCoordinatesOnDocument(int left, int top, int width, int height) { selection = new Rectangle(left, top, width, height); Redraw(); }
+
         public void ClearRect() { selection = Rectangle.Empty; Redraw(); }
 
         public void CenterOnRect()

@@ -141,8 +141,9 @@ Public Class SylaLinTests
         Assert.Equal({"Document 2/2", "Document 1/2"}, docs.ToArray)
     End Sub
 
-    ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page. The
-    ' documents are filed into a folder of the tree with a profile and imported into the repository.
+    ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page. The first
+    ' document's page is turned by the ribbon, both are filed with a profile, an index value, the name typed and the OCR
+    ' box into the folder clicked in the tree, and imported into the repository.
     <Fact>
     Public Sub AScanOfThreePagesSplitsAtTheBlankPageIntoTwoDocumentsThatAreImported()
         ScannerFolder(3)
@@ -153,23 +154,33 @@ Public Class SylaLinTests
                                        CType(GetType(frmdialogscan).GetProperty("btnScanMore", nf).GetValue(d), DevExpress.XtraEditors.SimpleButton).PerformClick()
                                    End Sub)
             b.On(Of frmgdpict_scanner)(Sub(f)
-                                           ' the folder Invoices under the drawer Main, then the profile
-                                           Dim tree = CType(GetType(frmgdpict_scanner).GetProperty("trvLocation", nf).GetValue(f), DevExpress.XtraTreeList.TreeList)
+                                           Dim c = Function(n As String) GetType(frmgdpict_scanner).GetProperty(n, nf).GetValue(f)
+                                           ' the folder Invoices under the drawer Main, clicked once
+                                           Dim tree = CType(c("trvLocation"), DevExpress.XtraTreeList.TreeList)
+                                           tree.FocusedNode = tree.Nodes(0).Nodes(0)
                                            tree.Nodes(0).Nodes(0).Expanded = True
                                            tree.FocusedNode = tree.Nodes(0).Nodes(0).Nodes(0)
                                            ' the pages are finished by the post-scan thread, which hands them to the window
                                            Scan(f, 50)
-                                           Dim ds = CType(GetType(frmgdpict_scanner).GetProperty("dsscan", nf).GetValue(f), DataSet)
+                                           Dim ds = CType(c("dsscan"), DataSet)
                                            pages = String.Join(",", ds.Tables("MASTER").Rows.Cast(Of DataRow).Select(Function(r) ds.Tables("CHILD").Select("DOCID=" & CStr(r("DOCID"))).Length))
-                                           ' the file name box holds a name (the documents keep the names the scan gave them)
-                                           CType(GetType(frmgdpict_scanner).GetProperty("mrusim_filename", nf).GetValue(f), Control).Text = "Letter"
-                                           CType(GetType(frmgdpict_scanner).GetProperty("btnSimImport", nf).GetValue(f), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                                           ' the first document's page ticked and turned right
+                                           Dim viewer = CType(c("sylaLin"), DVImageViewer.DVViewer)
+                                           Dim gallery = CType(GetType(DVImageViewer.DVViewer).GetProperty("mainGallery", nf).GetValue(viewer), DevExpress.XtraBars.Ribbon.GalleryControl).Gallery
+                                           gallery.Groups(0).Items(0).Checked = True
+                                           CType(c("tbtnRotateright"), DevExpress.XtraBars.BarItem).PerformClick()
+                                           ' the first document selected: its name typed, the index value, the OCR box
+                                           viewer.SetDocumentFocus(CType(gallery.Groups(0).Tag, DVImageViewer.DVViewer.DocDetails).DocId)
+                                           CType(c("mrusim_filename"), Control).Text = "INV-4711"
+                                           CType(GetType(ProfileProperty.ProfileProperty).GetProperty("gvProfile", nf).GetValue(c("PropProfSim")), DevExpress.XtraGrid.Views.Grid.GridView).SetRowCellValue(0, "PROPERTYVALUE", "Acme")
+                                           CType(c("chkOCR"), DevExpress.XtraEditors.CheckEdit).Checked = True
+                                           CType(c("btnSimImport"), DevExpress.XtraEditors.SimpleButton).PerformClick()
                                            For i As Integer = 1 To 30
                                                Application.DoEvents()
                                                Threading.Thread.Sleep(100)
                                            Next
                                            left = ds.Tables("MASTER").Rows.Count
-                                           again = CType(GetType(frmgdpict_scanner).GetProperty("btnScan", nf).GetValue(f), Control).CanSelect
+                                           again = CType(c("btnScan"), Control).CanSelect
                                            f.Close()
                                        End Sub)
             MainModule.Main()
@@ -177,8 +188,11 @@ Public Class SylaLinTests
         Environment.SetEnvironmentVariable("DVSB_SCANNER_DIR", Nothing)
         ' the blank page opens the second document and, as the job skips blank pages, is not kept
         Assert.Equal("1,1", pages)
-        ' both documents are filed in Invoices with the profile
-        Assert.Equal(2, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM CONTAINER WHERE FOLDERID='FD00000001' AND PROFID='PF0001'")))
+        ' both documents are filed in Invoices with the profile, their page count and thumbnail, the OCR flag of a TIFF
+        ' (the OCR service takes PDFs) and the index value; the first under the name typed
+        Dim rows = SqlServerFixture.Scalar("SELECT COUNT(*) FROM CONTAINER WHERE FOLDERID='FD00000001' AND PROFID='PF0001' AND PAGECOUNT=1 AND THUMBNAIL IS NOT NULL AND OCR_FLAG=0")
+        Assert.Equal(2, CInt(rows))
+        Assert.Equal("Acme", CStr(SqlServerFixture.Scalar("SELECT MAX(P.PROPERTYVALUE) FROM FILEPROPERTIES P JOIN CONTAINER C ON C.FILEID=P.FILEID WHERE C.FOLDERID='FD00000001' AND C.FILENAME='INV-4711.tif'")))
         ' the station's batch is emptied and the next batch can be scanned
         Assert.Equal(0, left)
         Assert.True(again)
