@@ -868,8 +868,8 @@ Partial Class frmgdpict_scanner
         For Each tb As DevExpress.XtraEditors.Repository.RepositoryItemTrackBar In {Me.rptbBrightness, Me.rptbContrast, Me.rptbGamma, Me.rptbred, Me.rptbgreen, Me.rptbblue}
             tb.Minimum = -100 : tb.Maximum = 100
         Next
-        Me.RepositoryItemZoomTrackBar5.Minimum = 10 : Me.RepositoryItemZoomTrackBar5.Maximum = 400
-        Me.RepositoryItemZoomTrackBar7.Minimum = 1 : Me.RepositoryItemZoomTrackBar7.Maximum = 10
+        Me.RepositoryItemZoomTrackBar5.Minimum = 10 : Me.RepositoryItemZoomTrackBar5.Maximum = 400 : Me.ttbarzoompg.EditValue = 100
+        Me.RepositoryItemZoomTrackBar7.Minimum = 10 : Me.RepositoryItemZoomTrackBar7.Maximum = 200 : Me.ttbarzoomth.EditValue = 50
         Me.tbstBlbkPg.Visibility = DevExpress.XtraBars.BarItemVisibility.Never
         Me.ttbarzoompg.Edit = Me.RepositoryItemZoomTrackBar5
         Me.ttbarGamma.Edit = Me.rptbGamma
@@ -916,9 +916,9 @@ Partial Class frmgdpict_scanner
                     End Sub
         place(Me.btnScan, 8, 6, 90, My.Resources.Resources.Scanner_btnScan_Text1)
         place(Me.lblSimScannerName, 106, 10, 206, Nothing)
-        place(Me.chkSkpBlnkPg, 8, 38, 140, "Skip blank pages")
-        place(Me.Label18, 150, 40, 70, My.Resources.Resources.Scan_PageSkipMsg)
-        place(Me.spnBlnkPg, 240, 38, 70, Nothing)
+        place(Me.chkSkpBlnkPg, 8, 38, 122, "Skip blank pages")
+        place(Me.Label18, 130, 40, 128, My.Resources.Resources.Scan_PageSkipMsg)
+        place(Me.spnBlnkPg, 258, 38, 54, Nothing)
         place(Me.chkAutoDeskew, 8, 62, 140, "Auto deskew")
         place(Me.chkDplx, 150, 62, 140, "Duplex")
         place(Me.chkOCR, 8, 86, 140, "OCR")

@@ -301,7 +301,7 @@ namespace DevExpress.XtraBars
             }
             base.AddViews(target, link, menu);
         }
-        internal override void UpdateView(ToolStripItem v) { v.Enabled = Enabled; v.Available = Visibility != BarItemVisibility.Never; v.ToolTipText = Caption; if (v is ToolStripLabel) v.Text = Caption; }
+        internal override void UpdateView(ToolStripItem v) { v.Enabled = Enabled; v.Available = Visibility != BarItemVisibility.Never; v.ToolTipText = Caption; if (v is ToolStripLabel) v.Text = Caption; if (v is ToolStripControlHost h) h.Control.Visible = v.Available; }
     }
 
     public abstract class PopupControl : Component
