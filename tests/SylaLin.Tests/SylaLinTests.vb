@@ -92,7 +92,7 @@ Public Class SylaLinTests
     <Fact>
     Public Sub TheImageToolsEditTheSelectedPage()
         ScannerFolder(3)
-        Dim before As String = Nothing, negated As String = Nothing, colours As New List(Of String), thumbCyan As Boolean, docs As New List(Of String)
+        Dim before As String = Nothing, negated As String = Nothing, undone As String = Nothing, colours As New List(Of String), thumbCyan As Boolean, docs As New List(Of String)
         Using b As New Boxes
             b.On(Of frmdialogscan)(Sub(d) CType(GetType(frmdialogscan).GetProperty("btnScanMore", nf).GetValue(d), DevExpress.XtraEditors.SimpleButton).PerformClick())
             b.On(Of frmgdpict_scanner)(Sub(f)
@@ -121,6 +121,11 @@ Public Class SylaLinTests
                                                Dim c As Drawing.Color = square()
                                                colours.Add(If(c.R = c.G AndAlso c.G = c.B, "grey " & If(c.R = 0 OrElse c.R = 255, "black or white", "shade"), c.Name))
                                            Next
+                                           ' the three changes undone one by one: the page has its scanned file again
+                                           For i As Integer = 1 To 3
+                                               item("tbtnUndo").PerformClick()
+                                           Next
+                                           undone = CStr(page("FILENAME"))
                                            ' the page shown in page view, whose next and previous document buttons go to the second document and back
                                            Dim shownPage = CType(thumb.Tag, DVImageViewer.DVViewer.PageDetails)
                                            viewer.SetPageFocus(shownPage.DocId, shownPage.PageId)
@@ -139,6 +144,40 @@ Public Class SylaLinTests
         Assert.Equal({"ff00ffff", "grey shade", "grey black or white"}, colours.ToArray)
         Assert.True(thumbCyan)
         Assert.Equal({"Document 2/2", "Document 1/2"}, docs.ToArray)
+        Assert.Equal(before, undone)
+    End Sub
+
+    ' Zone OCR in page view: the area drawn on the page is read by tesseract into the box the user is in (the file name).
+    <Fact>
+    Public Sub ZoneOcrReadsTheAreaDrawnIntoTheFileNameBox()
+        ScannerFolder(1)
+        Dim text As String = Nothing
+        Using b As New Boxes
+            b.On(Of frmdialogscan)(Sub(d) CType(GetType(frmdialogscan).GetProperty("btnScanMore", nf).GetValue(d), DevExpress.XtraEditors.SimpleButton).PerformClick())
+            b.On(Of frmgdpict_scanner)(Sub(f)
+                                           Dim c = Function(n As String) GetType(frmgdpict_scanner).GetProperty(n, nf).GetValue(f)
+                                           Scan(f, 30)
+                                           Dim viewer = CType(c("sylaLin"), DVImageViewer.DVViewer)
+                                           Dim gallery = CType(GetType(DVImageViewer.DVViewer).GetProperty("mainGallery", nf).GetValue(viewer), DevExpress.XtraBars.Ribbon.GalleryControl).Gallery
+                                           Dim shown = CType(gallery.Groups(0).Items(0).Tag, DVImageViewer.DVViewer.PageDetails)
+                                           viewer.SetPageFocus(shown.DocId, shown.PageId)
+                                           CType(c("tbtnPageView"), DevExpress.XtraBars.BarItem).PerformClick()
+                                           CType(c("tbtbZoneOCR"), DevExpress.XtraBars.BarItem).PerformClick()
+                                           Dim box = CType(c("mrusim_filename"), DevExpress.XtraEditors.BaseEdit)
+                                           f.Activate()
+                                           box.Focus()
+                                           Application.DoEvents()
+                                           ' the line of text drawn round with the mouse
+                                           Dim gd = CType(c("GdViewer1"), GdPicture10.GdViewer)
+                                           gd.SetRectCoordinatesOnDocument(0, 30, 200, 40)
+                                           GetType(Control).GetMethod("OnMouseUp", nf).Invoke(gd, {New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0)})
+                                           text = box.Text
+                                           f.Close()
+                                       End Sub)
+            MainModule.Main()
+        End Using
+        Environment.SetEnvironmentVariable("DVSB_SCANNER_DIR", Nothing)
+        Assert.Contains("Page 1 of the scan", text)
     End Sub
 
     ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page. The first
