@@ -713,6 +713,7 @@ Partial Public Class frmgdpict_scanner
 
     ''' <summary>The crop area typed in the spin boxes shown on the page.</summary>
     Private Sub RepositoryItemSpinEditCrop_EditValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles RepositoryItemSpinEditLeft.EditValueChanged, RepositoryItemSpinEditTop.EditValueChanged, RepositoryItemSpinEditWidth.EditValueChanged, RepositoryItemSpinEditHeight.EditValueChanged
+        If blnupdatingTracker Then Exit Sub
         Dim r As Object = RepoOf(sender)
         Dim item As DevExpress.XtraBars.BarEditItem = If(r Is RepositoryItemSpinEditLeft, tbspnLeft, If(r Is RepositoryItemSpinEditTop, tbspnTop, If(r Is RepositoryItemSpinEditWidth, tbspnWidth, tbspnHeight)))
         If TypeOf sender Is DevExpress.XtraEditors.BaseEdit Then item.EditValue = CType(sender, DevExpress.XtraEditors.BaseEdit).EditValue
