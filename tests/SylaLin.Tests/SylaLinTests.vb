@@ -86,7 +86,7 @@ Public Class SylaLinTests
     <Fact>
     Public Sub TheImageToolsEditTheSelectedPage()
         ScannerFolder(3)
-        Dim before As String = Nothing, negated As String = Nothing, colours As New List(Of String), thumbCyan As Boolean, docs As New List(Of String)
+        Dim before As String = Nothing, negated As String = Nothing, undone As String = Nothing, colours As New List(Of String), thumbCyan As Boolean, docs As New List(Of String)
         Using b As New Boxes
             b.On(Of frmdialogscan)(Sub(d) CType(GetType(frmdialogscan).GetProperty("btnScanMore", nf).GetValue(d), DevExpress.XtraEditors.SimpleButton).PerformClick())
             b.On(Of frmgdpict_scanner)(Sub(f)
@@ -115,6 +115,11 @@ Public Class SylaLinTests
                                                Dim c As Drawing.Color = square()
                                                colours.Add(If(c.R = c.G AndAlso c.G = c.B, "grey " & If(c.R = 0 OrElse c.R = 255, "black or white", "shade"), c.Name))
                                            Next
+                                           ' the three changes undone one by one: the page has its scanned file again
+                                           For i As Integer = 1 To 3
+                                               item("tbtnUndo").PerformClick()
+                                           Next
+                                           undone = CStr(page("FILENAME"))
                                            ' the page shown in page view, whose next and previous document buttons go to the second document and back
                                            Dim shownPage = CType(thumb.Tag, DVImageViewer.DVViewer.PageDetails)
                                            viewer.SetPageFocus(shownPage.DocId, shownPage.PageId)
@@ -133,10 +138,45 @@ Public Class SylaLinTests
         Assert.Equal({"ff00ffff", "grey shade", "grey black or white"}, colours.ToArray)
         Assert.True(thumbCyan)
         Assert.Equal({"Document 2/2", "Document 1/2"}, docs.ToArray)
+        Assert.Equal(before, undone)
     End Sub
 
-    ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page. The
-    ' documents are filed into a folder of the tree with a profile and imported into the repository.
+    ' Zone OCR in page view: the area drawn on the page is read by tesseract into the box the user is in (the file name).
+    <Fact>
+    Public Sub ZoneOcrReadsTheAreaDrawnIntoTheFileNameBox()
+        ScannerFolder(1)
+        Dim text As String = Nothing
+        Using b As New Boxes
+            b.On(Of frmdialogscan)(Sub(d) CType(GetType(frmdialogscan).GetProperty("btnScanMore", nf).GetValue(d), DevExpress.XtraEditors.SimpleButton).PerformClick())
+            b.On(Of frmgdpict_scanner)(Sub(f)
+                                           Dim c = Function(n As String) GetType(frmgdpict_scanner).GetProperty(n, nf).GetValue(f)
+                                           Scan(f, 30)
+                                           Dim viewer = CType(c("sylaLin"), DVImageViewer.DVViewer)
+                                           Dim gallery = CType(GetType(DVImageViewer.DVViewer).GetProperty("mainGallery", nf).GetValue(viewer), DevExpress.XtraBars.Ribbon.GalleryControl).Gallery
+                                           Dim shown = CType(gallery.Groups(0).Items(0).Tag, DVImageViewer.DVViewer.PageDetails)
+                                           viewer.SetPageFocus(shown.DocId, shown.PageId)
+                                           CType(c("tbtnPageView"), DevExpress.XtraBars.BarItem).PerformClick()
+                                           CType(c("tbtbZoneOCR"), DevExpress.XtraBars.BarItem).PerformClick()
+                                           Dim box = CType(c("mrusim_filename"), DevExpress.XtraEditors.BaseEdit)
+                                           f.Activate()
+                                           box.Focus()
+                                           Application.DoEvents()
+                                           ' the line of text drawn round with the mouse
+                                           Dim gd = CType(c("GdViewer1"), GdPicture10.GdViewer)
+                                           gd.SetRectCoordinatesOnDocument(0, 30, 200, 40)
+                                           GetType(Control).GetMethod("OnMouseUp", nf).Invoke(gd, {New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0)})
+                                           text = box.Text
+                                           f.Close()
+                                       End Sub)
+            MainModule.Main()
+        End Using
+        Environment.SetEnvironmentVariable("DVSB_SCANNER_DIR", Nothing)
+        Assert.Contains("Page 1 of the scan", text)
+    End Sub
+
+    ' The scanner stand-in feeds the files of DVSB_SCANNER_DIR; the job separates documents at a blank page. The first
+    ' document's page is turned by the ribbon, both are filed with a profile, an index value, the name typed and the OCR
+    ' box into the folder clicked in the tree, and imported into the repository.
     <Fact>
     Public Sub AScanOfThreePagesSplitsAtTheBlankPageIntoTwoDocumentsThatAreImported()
         ScannerFolder(3)
@@ -147,23 +187,33 @@ Public Class SylaLinTests
                                        CType(GetType(frmdialogscan).GetProperty("btnScanMore", nf).GetValue(d), DevExpress.XtraEditors.SimpleButton).PerformClick()
                                    End Sub)
             b.On(Of frmgdpict_scanner)(Sub(f)
-                                           ' the folder Invoices under the drawer Main, then the profile
-                                           Dim tree = CType(GetType(frmgdpict_scanner).GetProperty("trvLocation", nf).GetValue(f), DevExpress.XtraTreeList.TreeList)
+                                           Dim c = Function(n As String) GetType(frmgdpict_scanner).GetProperty(n, nf).GetValue(f)
+                                           ' the folder Invoices under the drawer Main, clicked once
+                                           Dim tree = CType(c("trvLocation"), DevExpress.XtraTreeList.TreeList)
+                                           tree.FocusedNode = tree.Nodes(0).Nodes(0)
                                            tree.Nodes(0).Nodes(0).Expanded = True
                                            tree.FocusedNode = tree.Nodes(0).Nodes(0).Nodes(0)
                                            ' the pages are finished by the post-scan thread, which hands them to the window
                                            Scan(f, 50)
-                                           Dim ds = CType(GetType(frmgdpict_scanner).GetProperty("dsscan", nf).GetValue(f), DataSet)
+                                           Dim ds = CType(c("dsscan"), DataSet)
                                            pages = String.Join(",", ds.Tables("MASTER").Rows.Cast(Of DataRow).Select(Function(r) ds.Tables("CHILD").Select("DOCID=" & CStr(r("DOCID"))).Length))
-                                           ' the file name box holds a name (the documents keep the names the scan gave them)
-                                           CType(GetType(frmgdpict_scanner).GetProperty("mrusim_filename", nf).GetValue(f), Control).Text = "Letter"
-                                           CType(GetType(frmgdpict_scanner).GetProperty("btnSimImport", nf).GetValue(f), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                                           ' the first document's page ticked and turned right
+                                           Dim viewer = CType(c("sylaLin"), DVImageViewer.DVViewer)
+                                           Dim gallery = CType(GetType(DVImageViewer.DVViewer).GetProperty("mainGallery", nf).GetValue(viewer), DevExpress.XtraBars.Ribbon.GalleryControl).Gallery
+                                           gallery.Groups(0).Items(0).Checked = True
+                                           CType(c("tbtnRotateright"), DevExpress.XtraBars.BarItem).PerformClick()
+                                           ' the first document selected: its name typed, the index value, the OCR box
+                                           viewer.SetDocumentFocus(CType(gallery.Groups(0).Tag, DVImageViewer.DVViewer.DocDetails).DocId)
+                                           CType(c("mrusim_filename"), Control).Text = "INV-4711"
+                                           CType(GetType(ProfileProperty.ProfileProperty).GetProperty("gvProfile", nf).GetValue(c("PropProfSim")), DevExpress.XtraGrid.Views.Grid.GridView).SetRowCellValue(0, "PROPERTYVALUE", "Acme")
+                                           CType(c("chkOCR"), DevExpress.XtraEditors.CheckEdit).Checked = True
+                                           CType(c("btnSimImport"), DevExpress.XtraEditors.SimpleButton).PerformClick()
                                            For i As Integer = 1 To 30
                                                Application.DoEvents()
                                                Threading.Thread.Sleep(100)
                                            Next
                                            left = ds.Tables("MASTER").Rows.Count
-                                           again = CType(GetType(frmgdpict_scanner).GetProperty("btnScan", nf).GetValue(f), Control).CanSelect
+                                           again = CType(c("btnScan"), Control).CanSelect
                                            f.Close()
                                        End Sub)
             MainModule.Main()
@@ -171,8 +221,11 @@ Public Class SylaLinTests
         Environment.SetEnvironmentVariable("DVSB_SCANNER_DIR", Nothing)
         ' the blank page opens the second document and, as the job skips blank pages, is not kept
         Assert.Equal("1,1", pages)
-        ' both documents are filed in Invoices with the profile
-        Assert.Equal(2, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM CONTAINER WHERE FOLDERID='FD00000001' AND PROFID='PF0001'")))
+        ' both documents are filed in Invoices with the profile, their page count and thumbnail, the OCR flag of a TIFF
+        ' (the OCR service takes PDFs) and the index value; the first under the name typed
+        Dim rows = SqlServerFixture.Scalar("SELECT COUNT(*) FROM CONTAINER WHERE FOLDERID='FD00000001' AND PROFID='PF0001' AND PAGECOUNT=1 AND THUMBNAIL IS NOT NULL AND OCR_FLAG=0")
+        Assert.Equal(2, CInt(rows))
+        Assert.Equal("Acme", CStr(SqlServerFixture.Scalar("SELECT MAX(P.PROPERTYVALUE) FROM FILEPROPERTIES P JOIN CONTAINER C ON C.FILEID=P.FILEID WHERE C.FOLDERID='FD00000001' AND C.FILENAME='INV-4711.tif'")))
         ' the station's batch is emptied and the next batch can be scanned
         Assert.Equal(0, left)
         Assert.True(again)
