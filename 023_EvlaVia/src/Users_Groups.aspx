@@ -67,10 +67,8 @@
   <dx:ASPxGridView ID="gvConUsers" runat="server" OnDataBinding="gvConUsers_DataBinding" />
   <dx:ASPxLabel ID="lblConcUserCnt" runat="server" />
   <dx:ASPxLabel ID="lblConcUserCntAns" runat="server" />
-  <dx:ASPxButton ID="btnConNew" runat="server" AutoPostBack="false" Text="New" ClientSideEvents-Click="function(){Post('CONVALIDATION');}" 
-/>
-  <dx:ASPxButton ID="btnConEdit" runat="server" AutoPostBack="false" Text="Edit" ClientSideEvents-Click="function(){ugUser(2, 'ConcurrentUser', 'gvConUsers');}" 
-/>
+  <dx:ASPxButton ID="btnConNew" runat="server" AutoPostBack="false" Text="New" ClientSideEvents-Click="function(){Post('CONVALIDATION');}" />
+  <dx:ASPxButton ID="btnConEdit" runat="server" AutoPostBack="false" Text="Edit" ClientSideEvents-Click="function(){ugUser(2, 'ConcurrentUser', 'gvConUsers');}" />
   <dx:ASPxButton ID="btnConcDelete" runat="server" AutoPostBack="false" Text="Delete" />
   <dx:ASPxGridView ID="gvConADUsers" runat="server" OnDataBinding="gvConADUsers_DataBinding" />
   <dx:ASPxLabel ID="lblConcADUserCnt" runat="server" />
