@@ -260,6 +260,8 @@ namespace SqlServerStandIn
             c.CreateFunction("tsql_exp", (object a) => N(a) == null ? null : (object)Math.Exp(Num(a)));
             c.CreateFunction("tsql_sign", (object a) => N(a) == null ? null : (object)(long)Math.Sign(Num(a)));
             c.CreateFunction("tsql_rand", (object[] a) => Rnd.NextDouble());
+            // SERVERPROPERTY: a function, so that an unnamed column's name (the call's text) stays short
+            c.CreateFunction<object, object>("tsql_serverproperty", p => { switch (Str(p).ToUpperInvariant()) { case "PRODUCTVERSION": return "16.0.1000.6"; case "COLLATION": return "SQL_Latin1_General_CP1_CI_AS"; case "EDITION": return "Express Edition (64-bit)"; case "SERVERNAME": case "MACHINENAME": return "STANDIN"; case "ISFULLTEXTINSTALLED": return 1L; case "FILESTREAMCONFIGUREDLEVEL": return 2L; default: return null; } });
             c.CreateFunction("tsql_isnumeric", (object v) => N(v) != null && (IsNum(v) || double.TryParse(Str(v), NumberStyles.Any, Inv, out _)) ? 1L : 0L);
             c.CreateFunction("tsql_isdate", (object v) => N(v) != null && !IsNum(v) && Values.TryDate(v, out _) ? 1L : 0L);
             c.CreateFunction("tsql_charindex", (object[] a) =>

@@ -281,8 +281,9 @@ namespace SqlServerStandIn
                 case "ERROR_LINE": return "1";
                 case "ERROR_PROCEDURE": return "NULL";
                 case "DATABASEPROPERTYEX": return "(CASE upper(" + A(1) + ") WHEN 'COLLATION' THEN 'SQL_Latin1_General_CP1_CI_AS' WHEN 'STATUS' THEN 'ONLINE' WHEN 'RECOVERY' THEN 'SIMPLE' WHEN 'USERACCESS' THEN 'MULTI_USER' WHEN 'ISFULLTEXTENABLED' THEN 1 END)";
-                case "SERVERPROPERTY": return "(CASE upper(" + A(0) + ") WHEN 'PRODUCTVERSION' THEN '16.0.1000.6' WHEN 'COLLATION' THEN 'SQL_Latin1_General_CP1_CI_AS' WHEN 'EDITION' THEN 'Express Edition (64-bit)' WHEN 'SERVERNAME' THEN 'STANDIN' WHEN 'MACHINENAME' THEN 'STANDIN' WHEN 'ISFULLTEXTINSTALLED' THEN 1 END)";
+                case "SERVERPROPERTY": return "tsql_serverproperty(" + A(0) + ")";
                 case "FULLTEXTSERVICEPROPERTY": return "1";
+                case "IS_SRVROLEMEMBER": return "1"; // the stand-in's logins are sysadmins
                 case "DM_FTS_INDEX_KEYWORDS": return "(SELECT NULL AS display_term, 0 AS keyword, 0 AS column_id, 0 AS document_count WHERE 0)";
                 case "CONTAINS": case "FREETEXT": return "tsql_contains(" + A(0) + "," + A(1) + "," + (name == "FREETEXT" ? "1" : "0") + ")";
                 case "ISNUMERIC": case "ISDATE": case "CHARINDEX": case "RIGHT": case "REPLICATE": case "STUFF": case "REVERSE": case "CONCAT": case "FLOOR": case "POWER": case "SQRT": case "STR": case "SPACE": case "PATINDEX": case "FORMAT": case "SIGN": case "SQUARE": case "LOG": case "EXP": case "RAND": case "QUOTENAME":
