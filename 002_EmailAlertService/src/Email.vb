@@ -35,6 +35,8 @@ Public Class Email
     Dim dbUserName, DVsa As String
 
     Protected Overrides Sub OnStart(ByVal args() As String)
+        ' A service has no desktop: its errors go to the log, no message box waits for an answer.
+        GalbeRio.ModMain.show_error = False
         Try
 
 

@@ -147,6 +147,8 @@ Public Class MelranexOCR
 ''' thread starts, no work is ever done.
 ''' </summary>
 Protected Overrides Sub OnStart(ByVal args() As String)
+        ' A service has no desktop: its errors go to the log, no message box waits for an answer.
+        show_error = False
         Try
             strPhysicalLoc = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
             strPhysicalLoc = strPhysicalLoc & "\Melranex\OCR"

@@ -102,6 +102,8 @@ Public Class WF_Email
     Private Property saPwd As Object
 
     Protected Overrides Sub OnStart(ByVal args() As String)
+        ' A service has no desktop: its errors go to the log, no message box waits for an answer.
+        GalbeRio.ModMain.show_error = False
         Try
 
             strDocsPath = "C:\"

@@ -19,6 +19,8 @@ Public Class EmailCaptureService
     End Sub
 
     Protected Overrides Sub OnStart(ByVal args() As String)
+        ' A service has no desktop: its errors go to the log, no message box waits for an answer.
+        show_error = False
         ServicesStop = False
         EmailCapLocation = Path.Combine(Path.GetTempPath(), "Melranex", "EmailCapture") & "\"
         captureTimer = New System.Threading.Timer(AddressOf CaptureTimer_Callback, Nothing, 0, 60000)

@@ -43,14 +43,27 @@ namespace System.ServiceProcess
                 throw new InvalidOperationException("Cannot start service " + s + " on computer '.'.",
                     new Win32Exception(2, "The system cannot find the file specified"));
             Directory.CreateDirectory(LockDir);
+            // A lock file left behind (a service ended without its stop) would make mono-service exit at once.
             File.Delete(LockFile(s));
+            // A service runs on a display of its own that lives as long as it does (no desktop: nobody sees it).
             var psi = s == "MelranexFileServer"
                 ? new ProcessStartInfo("mono", "\"" + exe + "\"")
-                : new ProcessStartInfo("mono-service", "-l:\"" + LockFile(s) + "\" -d:\"" + Path.GetDirectoryName(exe) + "\" \"" + exe + "\"");
+                : new ProcessStartInfo("xvfb-run", "-a -s \"-screen 0 1280x1024x24 -noreset\" mono-service --no-daemon -l:\"" + LockFile(s) + "\" -d:\"" + Path.GetDirectoryName(exe) + "\" \"" + exe + "\"");
             psi.UseShellExecute = false;
+            psi.RedirectStandardInput = psi.RedirectStandardOutput = psi.RedirectStandardError = s != "MelranexFileServer";
             psi.WorkingDirectory = Path.GetDirectoryName(exe);
             using (Process p = Process.Start(psi))
-                if (s == "MelranexFileServer") File.WriteAllText(LockFile(s), p.Id + Environment.NewLine);
+            {
+                if (s == "MelranexFileServer") { File.WriteAllText(LockFile(s), p.Id + Environment.NewLine); return; }
+                p.StandardInput.Close();
+                p.StandardOutput.ReadToEndAsync();
+                p.StandardError.ReadToEndAsync();
+                // As the service control manager does: a program that ends before it runs is a failed start.
+                for (DateTime end = DateTime.UtcNow.AddSeconds(60); Pid(s) == 0; Thread.Sleep(250))
+                    if (p.HasExited || DateTime.UtcNow > end)
+                        throw new InvalidOperationException("Cannot start service " + s + " on computer '.'.",
+                            new Win32Exception(1053, "The service did not respond to the start or control request in a timely fashion"));
+            }
         }
 
         // Ends the service's program with SIGTERM (mono-service then calls the service's OnStop).
@@ -58,6 +71,9 @@ namespace System.ServiceProcess
         {
             string s = ServiceName();
             int pid = Query() == ServiceControllerStatus.Running ? Pid(s) : 0;
+            // The file server's stand-in run by another program (shared, not started here) is let be and counted
+            // stopped until the next Start.
+            if (pid == 0 && s == "MelranexFileServer" && Accepts(3831)) { Directory.CreateDirectory(LockDir); File.WriteAllText(LockFile(s), "stopped"); return; }
             if (pid == 0) throw new InvalidOperationException("Cannot stop " + s + " service on computer '.'.");
             using (Process kill = Process.Start(new ProcessStartInfo("kill", "-TERM " + pid) { UseShellExecute = false }))
                 kill.WaitForExit();
@@ -100,12 +116,18 @@ namespace System.ServiceProcess
                     new Win32Exception(1060, "The specified service does not exist as an installed service"));
             if (s.StartsWith("MSSQL$", StringComparison.OrdinalIgnoreCase))
                 return Accepts(SqlPort()) ? ServiceControllerStatus.Running : ServiceControllerStatus.Stopped;
-            if (Pid(s) != 0 || s == "MelranexFileServer" && Accepts(3831)) return ServiceControllerStatus.Running;
+            if (Pid(s) != 0 || s == "MelranexFileServer" && !StoppedHere(s) && Accepts(3831)) return ServiceControllerStatus.Running;
             return ServiceControllerStatus.Stopped;
         }
 
         static string LockDir => Path.Combine(Path.GetTempPath(), "melranex-services");
         static string LockFile(string service) => Path.Combine(LockDir, service + ".lock");
+
+        static bool StoppedHere(string service)
+        {
+            try { return File.ReadAllText(LockFile(service)).Trim() == "stopped"; }
+            catch (Exception) { return false; }
+        }
 
         // The pid in the service's lock file when that process still runs, else 0.
         static int Pid(string service)
