@@ -1,16 +1,15 @@
 #!/usr/bin/env bash
 # Starts the mail servers the services use, on 127.0.0.1, from Debian's packages: an SMTP server (python3-aiosmtpd)
 # that keeps each mail it receives in the Maildir $MAIL_DATA/smtp, and an IMAP server (dovecot-imapd, with a local
-# configuration in $MAIL_DATA) holding one mailbox, user $MAIL_IMAP_USER, without TLS. With MAIL_IMAP_PASS empty (the
-# default) the mailbox takes the user with any password: a job whose password is left empty reaches it (a stored
-# password is decrypted through the placeholder key, so no job gets it back).
+# configuration in $MAIL_DATA) holding one mailbox, user $MAIL_IMAP_USER (an e-mail address, as the Server Manager's
+# E-mail Capture asks) with password $MAIL_IMAP_PASS, without TLS; with MAIL_IMAP_PASS empty it takes any password.
 # Enter them in the Server Manager's E-mail Setup (SMTP host 127.0.0.1, port $MAIL_SMTP_PORT, SSL off) and E-mail
 # Capture (IMAP host 127.0.0.1, port $MAIL_IMAP_PORT) tabs. Usage: scripts/mailservers.sh [start|stop]
 # Settings (environment): MAIL_SMTP_PORT (10025), MAIL_IMAP_PORT (10143), MAIL_DATA (~/.dvsb-mail),
-# MAIL_IMAP_USER (capture), MAIL_IMAP_PASS (empty).
+# MAIL_IMAP_USER (capture@corp.example), MAIL_IMAP_PASS (capture).
 set -e
 smtp_port="${MAIL_SMTP_PORT:-10025}" imap_port="${MAIL_IMAP_PORT:-10143}"
-data="${MAIL_DATA:-$HOME/.dvsb-mail}" user="${MAIL_IMAP_USER:-capture}" pass="${MAIL_IMAP_PASS:-}"
+data="${MAIL_DATA:-$HOME/.dvsb-mail}" user="${MAIL_IMAP_USER:-capture@corp.example}" pass="${MAIL_IMAP_PASS-capture}"
 listening() { (exec 3<>"/dev/tcp/127.0.0.1/$1") 2>/dev/null; }
 
 if [ "$1" = "stop" ]; then
@@ -40,11 +39,11 @@ default_internal_user = $owner
 default_internal_group = $(id -gn $owner)
 passdb {
   driver = passwd-file
-  args = scheme=PLAIN username_format=%n $data/users
+  args = scheme=PLAIN username_format=%u $data/users
 }
 userdb {
   driver = static
-  args = uid=$(id -u $owner) gid=$(id -g $owner) home=$data/home/%n
+  args = uid=$(id -u $owner) gid=$(id -g $owner) home=$data/home/%u
 }
 mail_location = maildir:~/Maildir
 first_valid_uid = $(id -u $owner)

@@ -751,7 +751,6 @@ Public Class EmailCapture
         Try
             If propertyKind = PropertyFor.Attachment Then
                 If Not IsNothing(Me.AttachmentProperty) Then
-                    If Me.AttachmentProperty.Count > 0 Then
                         atchSaveLocation = GetDynamicFileFolderName(Me.EmailFilling.AttachmentSaveLocation, msg)
                         If Me.EmailFilling.AttachmentSaveLocation.Contains("♠") Then
                             'Create destination folder if is not existing and contains dynamic variables.
@@ -869,12 +868,10 @@ Public Class EmailCapture
                                 dsFile.Tables("FILEPROPERTIES").Rows.Add(drFile)
                             Next
                         Next
-                    End If
                 End If
 
             ElseIf propertyKind = PropertyFor.Email Then
                 If Not IsNothing(Me.EmailProperty) Then
-                    If Me.EmailProperty.Count > 0 Then
                         emailSaveLocation = GetDynamicFileFolderName(Me.EmailFilling.EmailBodySaveLocation, msg)
                         If Me.EmailFilling.EmailBodySaveLocation.Contains("♠") Then
                             'Create destination folder if is not existing and contains dynamic variables.
@@ -994,7 +991,6 @@ Public Class EmailCapture
                             Next
                         Next
 
-                    End If
                 End If
             End If
 

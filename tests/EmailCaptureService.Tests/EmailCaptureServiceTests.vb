@@ -16,7 +16,7 @@ Partial Public NotInheritable Class SqlServerFixture
         ' The registry values setup writes for the capture service (its own key, as it reads them).
         SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\TORRIVEL\Server", "SQLInstanceName", "127.0.0.1," & Port)
         SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\TORRIVEL\Server", "DBName", "DVSB")
-        SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\TORRIVEL\Server", "TORRIVELSa", "")
+        SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\TORRIVEL\Server", "TORRIVELSa", GalbeRio.ModMain.EncryptString("x", "1m22vvv5"))
         GetType(EmailCapture).Assembly.GetType("Email_Capture_Service.MainModule").GetField("EmailCapLocation").SetValue(Nothing, Path.Combine(Path.GetTempPath(), "dvsb-capture-" & Port) & "/")
     End Sub
 
@@ -39,19 +39,20 @@ Public Class EmailCaptureServiceTests
         m.Body = b.ToMessageBody()
         Using c As New ImapClient()
             c.Connect("127.0.0.1", SqlServerFixture.Mail.ImapPort, MailKit.Security.SecureSocketOptions.None)
-            c.Authenticate(MailServers.ImapUser, "")
-            c.Inbox.Append(m)
+            c.Authenticate(MailServers.ImapUser, MailServers.ImapPassword)
+            c.Inbox.Append(New MailKit.AppendRequest(m))
             c.Disconnect(True)
         End Using
     End Sub
 
-    ''' <summary>A capture job on the mailbox with one rule filing attachments into FD00000001 (profile PR0001).</summary>
+    ''' <summary>A capture job on the mailbox as the E-mail Capture tab saves it (password encrypted) with one rule filing
+    ''' attachments under their own name into FD00000001 (profile PR0001, no index values).</summary>
     Private Shared Function AddJob(ByVal name As String, ByVal enabled As Boolean, ByVal captureAll As Boolean, ByVal field As String, ByVal value As String) As Integer
         Dim id As Integer = CInt(SqlServerFixture.Scalar("INSERT INTO EMAILCAPTURE (CAPTURENAME,ISENABLE,MAILSERVERTYPE,SERVERNAME,PORTNUMBER,PROTOCOLTYPE,SSL,USERNAME,USERPASSWORD,OUTBOXFOLDER,MAILDELETEFROMSERVER,EMAILINTERVALTIME) " &
-            "VALUES (@p0,@p1,'1','127.0.0.1',@p2,'IMAP',0,@p3,'','INBOX',0,5); SELECT SCOPE_IDENTITY()", name, enabled, SqlServerFixture.Mail.ImapPort, MailServers.ImapUser))
+            "VALUES (@p0,@p1,'1','127.0.0.1',@p2,'IMAP',0,@p3,@p4,'INBOX',0,5); SELECT SCOPE_IDENTITY()", name, enabled, SqlServerFixture.Mail.ImapPort, MailServers.ImapUser, GalbeRio.ModMain.EncryptString(MailServers.ImapPassword, "1m22vvv5")))
         Dim rule As Integer = CInt(SqlServerFixture.Scalar("INSERT INTO EMAILCAPTURERULEFILLING (EMAILCAPTUREID,NAME,RULEPRIORITY) VALUES (@p0,@p1,1); SELECT SCOPE_IDENTITY()", id, name))
         SqlServerFixture.Scalar("INSERT INTO EMAILCAPTURERULES (RULEFILLINGID,CAPTUREALL,MATCHALLRULES,FIELD,CONDITION,FIELDVALUE) VALUES (@p0,@p1,1,@p2,'Contains',@p3)", rule, captureAll, field, value)
-        SqlServerFixture.Scalar("INSERT INTO EMAILCAPTUREFILLING (RULEFILLINGID,ATTACHMENTSAVELOCATION,ATTACHMENTFILENAME,EMAILFILENAME,ATTACHMENTPROFILEID) VALUES (@p0,'\FD00000001','','','PR0001')", rule)
+        SqlServerFixture.Scalar("INSERT INTO EMAILCAPTUREFILLING (RULEFILLINGID,ATTACHMENTSAVELOCATION,ATTACHMENTFILENAME,EMAILFILENAME,ATTACHMENTPROFILEID) VALUES (@p0,'FD00000001','<<Attachment Name>>','','PR0001')", rule)
         Return id
     End Function
 
@@ -59,16 +60,16 @@ Public Class EmailCaptureServiceTests
         Return CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM CONTAINER WHERE FILENAME LIKE @p0 AND FOLDERID='FD00000001'", "%" & fileName))
     End Function
 
-    ' EmailCapture connects with the password it decrypts from TORRIVELSa through the placeholder key, which gives
-    ' Nothing: the job stops there ("information collection process fail" in DVEmail_Log.log) until a real key is in.
-    <Fact(Skip:="the job's database password is decrypted through the placeholder key")>
+    ' The service's timer runs the enabled job: the matching mail's attachment is filed under its own name.
+    <Fact>
     Public Sub RuleCapturesTheMatchingMailsAttachmentIntoItsFolder()
         Deliver("Invoice 4711", "invoice4711.txt")
         Deliver("Newsletter", "news.txt")
         Dim id As Integer = AddJob("Invoices", True, False, "Subject", "Invoice")
-        Using job As New EmailCapture(id)
+        Using service As New Email_Capture_Service.EmailCaptureService
+            service.CaptureTimer_Callback(Nothing)
         End Using
-        Assert.Equal(1, Captured("invoice4711.txt"))
+        Assert.Equal(1, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM CONTAINER WHERE FILENAME='invoice4711.txt' AND FOLDERID='FD00000001'")))
         Assert.Equal(0, Captured("news.txt"))
         Assert.Equal("content of invoice4711.txt", System.Text.Encoding.UTF8.GetString(CType(SqlServerFixture.Scalar("SELECT DOCUMENT FROM CONTAINER WHERE FILENAME LIKE '%invoice4711.txt'"), Byte())))
         Assert.False(IsDBNull(SqlServerFixture.Scalar("SELECT RULELASTFETCHON FROM EMAILCAPTURERULEFILLING WHERE EMAILCAPTUREID=@p0", id)))

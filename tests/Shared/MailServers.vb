@@ -12,7 +12,8 @@ Public NotInheritable Class MailServers
 
     Public ReadOnly SmtpPort As Integer = FreePort()
     Public ReadOnly ImapPort As Integer = FreePort()
-    Public Const ImapUser As String = "capture"
+    Public Const ImapUser As String = "capture@corp.example"
+    Public Const ImapPassword As String = "capture"
     Private ReadOnly data As String = Path.Combine(Path.GetTempPath(), "dvsb-mail-" & Guid.NewGuid.ToString("N"))
     Private ReadOnly script As String
 
