@@ -48,7 +48,8 @@ Namespace Global.DVSendEmail
                 builder.HtmlBody = body
                 If attachments IsNot Nothing Then
                     For Each strFile As String In attachments
-                        builder.Attachments.Add(strFile)
+                        ' Named by the file's own name, as the Windows path the callers build ends in it.
+                        builder.Attachments.Add(strFile.Split("\"c, "/"c).Last(), System.IO.File.ReadAllBytes(strFile))
                     Next
                 End If
                 msg.Body = builder.ToMessageBody()

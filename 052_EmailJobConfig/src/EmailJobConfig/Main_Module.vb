@@ -39,6 +39,8 @@ Public Module Main_Module
     ''' reads the database. A failure is only logged, and objDB then stays Nothing.
     ''' </summary>
     Sub New()
+        ' The scheduled task runs with no desktop: errors go to the log, no message box waits for an answer.
+        show_error = False
         Try
             sqlInstanceName = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("SQLInstanceName")
             DBName = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("DBName")
