@@ -557,6 +557,9 @@ END
 GO
 -- 023 EvlaVia: a new token of a shared link, request link or signature request (CreateSharedLink, createreqlink,
 -- CreateSignRequest): 32 hexadecimal digits of a new GUID, through a view (a function may not call NEWID itself).
+-- The updater (015) runs this script again on a database that has the view.
+IF OBJECT_ID('SHARE_NEWID') IS NOT NULL DROP VIEW SHARE_NEWID
+GO
 CREATE VIEW SHARE_NEWID AS SELECT NEWID() AS ID
 GO
 CREATE FUNCTION DBO.SHARE_GETTOKENID ()

@@ -31,9 +31,9 @@ Partial Module mainMod
         Try
             Dim licKey As String = CStr(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("DVSBKEY"))
             Dim conckey As String = CStr(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("CONCKEY"))
-            licKey = CStr(IIf(licKey = "", "", ModMain.DecryptString(licKey, CpuId)))
+            licKey = CStr(If(licKey = "", "", ModMain.DecryptString(licKey, CpuId)))
             If licKey = "" Then
-                licKey = CStr(IIf(conckey = "", "", ModMain.DecryptString(conckey, CpuId)))
+                licKey = CStr(If(conckey = "", "", ModMain.DecryptString(conckey, CpuId)))
             End If
             If licKey IsNot "" AndAlso (Registry.LocalMachine.OpenSubKey("Software\SYSDSBK").GetValue("TYPEDT") <> "" Or forceSetLicenseDate = True) Then
                 Dim odt As DateTime

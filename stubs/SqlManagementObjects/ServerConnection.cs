@@ -15,7 +15,6 @@ namespace Microsoft.SqlServer.Management.Common
     public class ServerConnection
     {
         private SqlConnection connection;
-        private SqlTransaction transaction;
 
         public ServerConnection() { }
 
@@ -70,23 +69,16 @@ namespace Microsoft.SqlServer.Management.Common
             if (connection != null && connection.State != ConnectionState.Closed) connection.Close();
         }
 
+        // As SMO: the transaction is the server's (T-SQL), so other commands on the shared connection run in it.
         public void BeginTransaction()
         {
             Connect();
-            transaction = connection.BeginTransaction();
+            ExecuteNonQuery("BEGIN TRANSACTION");
         }
 
-        public void CommitTransaction()
-        {
-            transaction?.Commit();
-            transaction = null;
-        }
+        public void CommitTransaction() => ExecuteNonQuery("COMMIT TRANSACTION");
 
-        public void RollBackTransaction()
-        {
-            transaction?.Rollback();
-            transaction = null;
-        }
+        public void RollBackTransaction() => ExecuteNonQuery("ROLLBACK TRANSACTION");
 
         // Runs a script batch by batch (split at GO lines) and returns the rows affected.
         public int ExecuteNonQuery(string sqlCommand)
@@ -137,7 +129,6 @@ namespace Microsoft.SqlServer.Management.Common
             var cmd = connection.CreateCommand();
             cmd.CommandText = text;
             cmd.CommandTimeout = StatementTimeout;
-            cmd.Transaction = transaction;
             if (parameters != null)
                 foreach (var p in parameters) cmd.Parameters.AddWithValue(p.Key, p.Value ?? DBNull.Value);
             return cmd;

@@ -390,6 +390,8 @@ namespace SqlServerStandIn
                     return Flow.Normal;
                 case SUse u:
                     {
+                        // USE of the database in use keeps its connection (and the open transaction).
+                        if (string.Equals(u.Db, Db, StringComparison.OrdinalIgnoreCase)) return Flow.Normal;
                         var old = Db; Open(u.Db); SyncCatalog(); r?.DbChanged(Db, old); return Flow.Normal;
                     }
                 case SRaise ra:
