@@ -436,7 +436,7 @@ Protected Overrides Sub OnStart(ByVal args() As String)
             For index = 0 To maxWMIRetryCount Step 1
                 Try
                     Const partialQuery As String = "win32_logicaldisk.deviceid="
-                    Dim volumeLetter As String = Environment.GetFolderPath(Environment.SpecialFolder.System).Substring(0, 2)
+                    Dim volumeLetter As String = Left(Environment.GetFolderPath(Environment.SpecialFolder.System), 2)
                     Dim d As ManagementObject = New ManagementObject(partialQuery & "'" & volumeLetter & "'")
                     d.Get()
                     Return d("VolumeSerialNumber").ToString()
