@@ -27,6 +27,10 @@ Partial Public NotInheritable Class SqlServerFixture
 
     Private Sub Started()
         Environment.SetEnvironmentVariable("TASKSCHEDULER_STANDIN_DIR", Path.Combine(Root, "tasks"))
+        ' The server's settings as setup stores them (the password encrypted).
+        For Each v As String() In {({"SQLInstanceName", "127.0.0.1," & Port}), ({"DBName", "DVSB"}), ({"DVSBSa", GalbeRio.ModMain.EncryptString("x", "1m22vvv5")})}
+            SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\DVSB\Server", v(0), v(1))
+        Next
     End Sub
 
     Private Sub Stopping()
@@ -58,12 +62,8 @@ Public Class EmailJobRunTests
         End Using
     End Sub
 
-    ' dvAutoEml.exe <JobId>. Its own connection is built from the password decrypted through the placeholder key,
-    ' which fails; the run is handed the database connection that the key would have opened.
+    ' dvAutoEml.exe <JobId>, as the job's task runs it.
     Private Shared Sub Run(ByVal id As Integer)
-        Dim db As New clsSQLDBOperation(SqlServerFixture.ConnectionString)
-        Global.EmailJobConfig.EmailJobConfig.Main_Module.objDB = db
-        obveFen.MainModule.objDB = db
         Global.EmailJobConfig.EmailJobConfig.Main_Module.main({CStr(id)})
     End Sub
 
@@ -81,7 +81,7 @@ Public Class EmailJobRunTests
         Assert.Single(sent)
         ' <<File Folder Name>> is the document's name path.
         Assert.Contains("Subject: Expiry of Legal\deal.txt", sent(0))
-        Assert.Contains("Content-Disposition: attachment", sent(0))
+        Assert.Contains("Content-Disposition: attachment; filename=deal.txt", sent(0))
         Assert.Contains("text of deal.txt", sent(0))
         Assert.Equal(1, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM SENTEMAILLOGTABLE WHERE JOBID=1 AND STATUS=1 AND SUBJECT='Expiry of Legal\deal.txt'")))
         Assert.False(IsDBNull(SqlServerFixture.Scalar("SELECT LASTRUNDATE FROM EMAILJOBCONFIGURATION WHERE JOBID=1")))

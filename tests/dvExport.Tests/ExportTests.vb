@@ -15,24 +15,23 @@ Partial Public NotInheritable Class SqlServerFixture
         Exec(c, "INSERT INTO FILEVERSION (FILEID,VERSION,FILECREATEDATE,DOCUMENT) VALUES ('FL0000000100003',3,'2024-04-01',@p0),('FL0000000200001',1,'2024-04-01',@p0)", Text.Encoding.ASCII.GetBytes("old"))
         Exec(c, "INSERT INTO EXP_DATAEXPORTJOBS (JOBID,JOBNAME,SOURCE,EXPORTTO,VERSIONING,LASTFILEMODTIME) VALUES (1,'Contracts','FD00000001',@p0,1,'2020-01-01'),(2,'Gone','FD00000002',@p0,1,'2020-01-01')", Path.Combine(Root, "out"))
     End Sub
+
+    ' The server's settings as setup stores them (the password encrypted).
+    Private Sub Started()
+        For Each v As String() In {({"SQLInstanceName", "127.0.0.1," & Port}), ({"DBName", "DVSB"}), ({"DVSBSa", GalbeRio.ModMain.EncryptString("x", "1m22vvv5")})}
+            SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\DVSB\Server", v(0), v(1))
+        Next
+    End Sub
 End Class
 
 <Collection("db")>
 Public Class ExportTests
     Private Shared ReadOnly M As Type = Type.GetType("dvExport.main_module, dvExport", True)
 
-    ' dvExport.exe's run after its connection: main stops before it here, since the password it connects with is
-    ' decrypted through the placeholder key; the job's work from there on is the module's own.
+    ' dvExport.exe <JobId>, as the job's task runs it.
     Private Shared Function RunJob(ByVal jobId As Integer) As DataTable
-        Dim f As BindingFlags = BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
-        M.GetField("objDb", f).SetValue(Nothing, New clsSQLDBOperation(SqlServerFixture.ConnectionString))
-        M.GetField("jobId", f).SetValue(Nothing, jobId)
-        Dim fail As New DataTable
-        fail.Columns.Add("FILEPATH", GetType(String))
-        M.GetField("dtExportFail", f).SetValue(Nothing, fail)
-        M.GetMethod("startMirroring").Invoke(Nothing, Nothing)
-        If fail.Rows.Count > 0 Then M.GetMethod("CreateCSVFile").Invoke(Nothing, New Object() {fail, CStr(M.GetField("exportLocation").GetValue(Nothing)) & "Failed_Exports.csv"})
-        Return fail
+        M.GetMethod("main").Invoke(Nothing, New Object() {New String() {CStr(jobId)}})
+        Return CType(M.GetField("dtExportFail", BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(Nothing), DataTable)
     End Function
 
     <Fact>
