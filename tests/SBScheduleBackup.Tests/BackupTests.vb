@@ -8,7 +8,10 @@ Partial Public NotInheritable Class SqlServerFixture
 
     ' The settings 014's setup and Backup tab write; the documents folder the program copies.
     Private Sub Seed(ByVal c As SqlConnection)
-        Exec(c, "INSERT INTO USERMASTER (USERID,USERNAME) VALUES ('UR0001','admin')")
+        ' Setup's rows (the administrator UR0001, the settings); the scheduled backup's alert switched on in E-mail
+        ' Setup (every run, not only failures).
+        RunScript(c, "DEFAULTEFORMS.sql")
+        Exec(c, "UPDATE SERVERSETTINGS SET TAGVAL='True' WHERE TAGNAME='SCHDBKP'")
     End Sub
 
     Private Sub Started()
@@ -16,6 +19,8 @@ Partial Public NotInheritable Class SqlServerFixture
         SetRegistry(Registry.LocalMachine, key, "SQLInstanceName", "127.0.0.1," & Port)
         SetRegistry(Registry.LocalMachine, key, "DBName", "DVSB")
         SetRegistry(Registry.LocalMachine, key, "DBUser", "DVSBSA")
+        SetRegistry(Registry.LocalMachine, key, "SAPwd", GalbeRio.ModMain.EncryptString("x", "1m22vvv5"))
+        SetRegistry(Registry.LocalMachine, key, "DVSBSa", GalbeRio.ModMain.EncryptString("x", "1m22vvv5"))
         SetRegistry(Registry.LocalMachine, key, "DocsLocation", Path.Combine(Root, "data"))
         SetRegistry(Registry.LocalMachine, key, "schBackupLocation", Path.Combine(Root, "backup"))
         SetRegistry(Registry.LocalMachine, key, "SPLITSCHBACKUP", "2")
@@ -36,14 +41,9 @@ Public Class BackupTests
         Me.db = db
     End Sub
 
-    ' dvScheduleBackup.exe's start, as the scheduled task runs it with \F or \I. The alert mail at its end stops
-    ' where the program builds its connection string from the password decrypted through the placeholder key (the
-    ' database backup itself goes through SMO's own connection), so the run ends in that error, which is let be.
+    ' dvScheduleBackup.exe's start, as the scheduled task runs it with \F or \I.
     Private Shared Sub Run(ByVal arg As String)
-        Try
-            Type.GetType("SBScheduleBackup.main_module, dvScheduleBackup", True).GetMethod("main").Invoke(Nothing, New Object() {New String() {arg}})
-        Catch ex As Reflection.TargetInvocationException When TypeOf ex.InnerException Is InvalidOperationException
-        End Try
+        Type.GetType("SBScheduleBackup.main_module, dvScheduleBackup", True).GetMethod("main").Invoke(Nothing, New Object() {New String() {arg}})
     End Sub
 
     Private Shared Function Setting(ByVal name As String) As String
@@ -60,7 +60,7 @@ Public Class BackupTests
     End Sub
 
     <Fact>
-    Public Sub FullBackupIsReadBackAndRotatedThenTheIncrementalStopsAtItsAlert()
+    Public Sub FullBackupIsReadBackAndRotatedThenTheIncrementalKeptEachWithItsAlert()
         Dim backup As String = Path.Combine(SqlServerFixture.Root, "backup")
         ' An older set: with bkSets 0 the next full backup drops it.
         Dim oldSet As String = Path.Combine(backup, "Melranex backup 01-Jan-2020 10.00")
@@ -77,11 +77,13 @@ Public Class BackupTests
         Restore(stripes.Reverse(), False)
         Assert.Equal(1, CInt(ReadBack("SELECT COUNT(*) FROM USERMASTER WHERE USERID='UR0001'")))
 
-        ' The differential is taken, then removed with its folder when the alert cannot be queued (see Run).
+        ' The differential goes into the full backup's set.
         Threading.Thread.Sleep(1100)
         Run("\I")
         Assert.StartsWith(fullSet & "\Increment backup ", Setting("lastIncrementalfolderpath"))
-        Assert.Empty(Directory.GetDirectories(fullSet, "Increment backup *"))
+        Assert.Single(Directory.GetDirectories(fullSet, "Increment backup *"))
+        Dim subject As String = New Resources.ResourceManager("SBScheduleBackup.Resources", Type.GetType("SBScheduleBackup.main_module, dvScheduleBackup").Assembly).GetString("EmailSubjectSuccess")
+        Assert.Equal(2, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM EMAILALERTQUEUE WHERE EMAILSUBJECT=@p0", subject)))
     End Sub
 
     <Fact>
