@@ -11,6 +11,7 @@ Partial Public NotInheritable Class SqlServerFixture
     Private Sub Started()
         SetRegistry(Registry.LocalMachine, "Software\Melranex\DVSB\Server", "SQLInstanceName", "127.0.0.1," & Port)
         SetRegistry(Registry.LocalMachine, "Software\Melranex\DVSB\Server", "DBName", "DVSB")
+        SetRegistry(Registry.LocalMachine, "Software\Melranex\DVSB\Server", "DVSBSa", GalbeRio.ModMain.EncryptString("x", "1m22vvv5"))
     End Sub
 End Class
 
@@ -27,16 +28,26 @@ Public Class UpdaterStartTests
     <Fact>
     Public Sub StartOnADatabaseAtTheCurrentReleaseUpdatesNothing()
         Dim before As Integer = If(File.Exists(LogFile), File.ReadAllLines(LogFile).Length, 0)
-        ' The updater's own connection takes the password decrypted through the placeholder key, which fails; it is
-        ' handed the connection that the key would have opened (Main keeps an open one).
-        Dim conn As New SqlConnection(SqlServerFixture.ConnectionString)
-        conn.Open()
-        M.GetField("conn").SetValue(Nothing, conn)
         M.GetMethod("Main").Invoke(Nothing, Nothing)
         Dim log As String() = File.ReadAllLines(LogFile).Skip(before).ToArray()
         Assert.Contains(log, Function(l) l.EndsWith("Database version 17.0, latest 17.0"))
         Assert.DoesNotContain(log, Function(l) l.Contains("Begin Transaction"))
         Assert.Equal("17.0", CStr(SqlServerFixture.Scalar("SELECT DBVERSION FROM SETTING WHERE SR_NO = 1")))
+    End Sub
+
+    ' A database one release behind: once the user confirms that everyone has left, release 17.0's scripts run in one
+    ' transaction (procedures and functions made again, its user settings added) and the database is at 17.0.
+    <Fact>
+    Public Sub StartOnADatabaseOneReleaseBehindBringsItUpToDate()
+        SqlServerFixture.Scalar("UPDATE SETTING SET DBVERSION='16.0' WHERE SR_NO = 1")
+        Dim before As Integer = If(File.Exists(LogFile), File.ReadAllLines(LogFile).Length, 0)
+        Using New Boxes()
+            M.GetMethod("Main").Invoke(Nothing, Nothing)
+        End Using
+        Dim log As String() = File.ReadAllLines(LogFile).Skip(before).ToArray()
+        Assert.Contains(log, Function(l) l.EndsWith("Database updated to 17.0"))
+        Assert.Equal("17.0", CStr(SqlServerFixture.Scalar("SELECT DBVERSION FROM SETTING WHERE SR_NO = 1")))
+        Assert.True(CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM sys.objects WHERE type='P'")) > 100)
     End Sub
 
     ' An update resumed at its last step moves each file kept under Docs (its folders' ids, then its own) into the
