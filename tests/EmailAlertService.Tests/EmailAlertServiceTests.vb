@@ -13,7 +13,8 @@ Partial Public NotInheritable Class SqlServerFixture
     Private Sub Started()
         Mail = New MailServers
         For Each t As String() In {({"SMTPHOST", "127.0.0.1"}), ({"SMTPPORTNO", CStr(Mail.SmtpPort)}), ({"SENDEREMAIL", "dms@corp.example"}),
-                                    ({"SENDERNAME", "DMS"}), ({"EMAILTO", "admin@corp.example"}), ({"ENABLEEMAILALERT", "True"})}
+                                    ({"SENDERNAME", "DMS"}), ({"EMAILTO", "admin@corp.example"}), ({"ENABLEEMAILALERT", "True"}),
+                                    ({"SMTPPWD", GalbeRio.ModMain.EncryptString("", "1m22vvv5")})}
             Scalar("UPDATE SERVERSETTINGS SET TAGVAL=@p1 WHERE TAGNAME=@p0", t(0), t(1))
         Next
         ' The service module (Friend) gets the connection OnStart builds from the registry.
@@ -46,6 +47,29 @@ Public Class EmailAlertServiceTests
         Loop While Now < deadline
         Return False
     End Function
+
+    ' The service's start as mono-service calls it (settings in the registry as setup stores them): its immediate
+    ' queue sends a waiting mail within seconds. Its timers are stopped at the end.
+    <Fact>
+    Public Sub ServiceStartSendsTheImmediateQueue()
+        For Each v As String() In {({"SQLInstanceName", "127.0.0.1," & SqlServerFixture.Port}), ({"DBName", "DVSB"}), ({"LNCULTURE", "en-US"}),
+                                   ({"DVSBSa", GalbeRio.ModMain.EncryptString("x", "1m22vvv5")})}
+            fixture.SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\DVSB\Server", v(0), v(1))
+        Next
+        SqlServerFixture.Scalar("INSERT INTO EMAILQUEUEIMMEDIATE (EMAILFROM,EMAILTO,EMAILSUBJECT,EMAILBODY) VALUES ('dms@corp.example','bob@corp.example','From the start','x')")
+        Dim service As New Email
+        Dim f As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Try
+            GetType(Email).GetMethod("OnStart", f).Invoke(service, New Object() {New String() {}})
+            Assert.True(ArrivedWith("Subject: From the start"))
+        Finally
+            Threading.Thread.Sleep(500)
+            For Each t As Reflection.FieldInfo In GetType(Email).GetFields(f).Where(Function(x) x.FieldType Is GetType(Threading.Timer))
+                CType(t.GetValue(service), Threading.Timer)?.Dispose()
+            Next
+            CType(GetType(Email).Assembly.GetType("EmailAlertService.mainMod").GetField("timerIndex").GetValue(Nothing), Threading.Timer)?.Dispose()
+        End Try
+    End Sub
 
     <Fact>
     Public Sub QueuedAlertIsSentAndMarkedDone()
