@@ -38,6 +38,11 @@ End Class
 <Collection("db")>
 Public Class WFEmailServiceTests
     Private Shared ReadOnly cs As String = SqlServerFixture.ConnectionString
+    Private ReadOnly fixture As SqlServerFixture
+
+    Public Sub New(ByVal fixture As SqlServerFixture)
+        Me.fixture = fixture
+    End Sub
 
     Private Shared Function Count(ByVal sql As String, ParamArray values() As Object) As Integer
         Return CInt(SqlServerFixture.Scalar(sql, values))
@@ -66,6 +71,34 @@ Public Class WFEmailServiceTests
         Assert.Equal("first scan", Text.Encoding.UTF8.GetString(CType(SqlServerFixture.Scalar("SELECT DOCUMENT FROM CONTAINER WHERE FILEID=@p0", fileId), Byte())))
         Assert.Equal("ACME", SqlServerFixture.Scalar("SELECT PROPERTYVALUE FROM FILEPROPERTIES WHERE FILEID=@p0 AND PROPERTYID='PP0001'", fileId))
         Assert.False(File.Exists(Path.Combine(dir, "scan1.txt")))
+    End Sub
+
+    ' The service's start as mono-service calls it (settings in the registry as setup stores them): its watch-folder
+    ' timer imports a dropped file at once. Its timers are stopped at the end.
+    <Fact>
+    Public Sub ServiceStartImportsTheWatchFolder()
+        Dim dir As String = Path.Combine(SqlServerFixture.Watch, "start")
+        Directory.CreateDirectory(dir)
+        AddWatchFolder(dir, DBNull.Value)
+        File.WriteAllText(Path.Combine(dir, "started.txt"), "x")
+        For Each v As String() In {({"SQLInstanceName", "127.0.0.1," & SqlServerFixture.Port}), ({"DBName", "DVSB"}), ({"DVSBSa", EncryptString("x", "1m22vvv5")})}
+            fixture.SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\DVSB\Server", v(0), v(1))
+        Next
+        Dim service As New WF_Email
+        Dim f As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Try
+            GetType(WF_Email).GetMethod("OnStart", f).Invoke(service, New Object() {New String() {}})
+            Dim until As Date = Now.AddSeconds(15)
+            Do While Count("SELECT COUNT(*) FROM CONTAINER WHERE FILENAME='started.txt'") = 0 AndAlso Now < until
+                Threading.Thread.Sleep(200)
+            Loop
+            Assert.Equal(1, Count("SELECT COUNT(*) FROM CONTAINER WHERE FILENAME='started.txt' AND FOLDERID='FD00000001'"))
+        Finally
+            Threading.Thread.Sleep(500)
+            For Each t As Reflection.FieldInfo In GetType(WF_Email).GetFields(f).Where(Function(x) x.FieldType Is GetType(Threading.Timer))
+                CType(t.GetValue(service), Threading.Timer)?.Dispose()
+            Next
+        End Try
     End Sub
 
     <Fact>
