@@ -1,7 +1,7 @@
 // Stand-in for the Windows service controller (System.ServiceProcess.ServiceController), which Mono lacks: the suite's
 // services run their built programs under Debian's mono-service (a lock file in $TMPDIR/melranex-services holds the
-// pid), the file server's stand-in as a plain program; SQL Server's state is read from its stand-in's port and its
-// start and stop are refused.
+// pid), the file server's stand-in as a plain program; SQL Server's state is read from its stand-in's port. A server
+// run by another program is not ended by Stop (see there).
 using System.ComponentModel;
 using System.Diagnostics;
 using System.IO;
@@ -39,6 +39,8 @@ namespace System.ServiceProcess
             if (Query() != ServiceControllerStatus.Stopped)
                 throw new InvalidOperationException("An instance of the service is already running.");
             string s = ServiceName(), exe = Program(s);
+            // A server let be on Stop (see there) that still answers counts as started again.
+            if (StoppedHere(s)) { File.Delete(LockFile(s)); if (Query() == ServiceControllerStatus.Running) return; }
             if (exe == null)
                 throw new InvalidOperationException("Cannot start service " + s + " on computer '.'.",
                     new Win32Exception(2, "The system cannot find the file specified"));
@@ -71,9 +73,9 @@ namespace System.ServiceProcess
         {
             string s = ServiceName();
             int pid = Query() == ServiceControllerStatus.Running ? Pid(s) : 0;
-            // The file server's stand-in run by another program (shared, not started here) is let be and counted
-            // stopped until the next Start.
-            if (pid == 0 && s == "MelranexFileServer" && Accepts(3831)) { Directory.CreateDirectory(LockDir); File.WriteAllText(LockFile(s), "stopped"); return; }
+            // A server's stand-in run by another program (the shared file server, the SQL Server stand-in of
+            // scripts/sqlserver.sh) is let be and counted stopped until the next Start.
+            if (pid == 0 && Query() == ServiceControllerStatus.Running) { Directory.CreateDirectory(LockDir); File.WriteAllText(LockFile(s), "stopped"); return; }
             if (pid == 0) throw new InvalidOperationException("Cannot stop " + s + " service on computer '.'.");
             using (Process kill = Process.Start(new ProcessStartInfo("kill", "-TERM " + pid) { UseShellExecute = false }))
                 kill.WaitForExit();
@@ -115,7 +117,7 @@ namespace System.ServiceProcess
                 throw new InvalidOperationException("Service " + name + " was not found on computer '.'.",
                     new Win32Exception(1060, "The specified service does not exist as an installed service"));
             if (s.StartsWith("MSSQL$", StringComparison.OrdinalIgnoreCase))
-                return Accepts(SqlPort()) ? ServiceControllerStatus.Running : ServiceControllerStatus.Stopped;
+                return !StoppedHere(s) && Accepts(SqlPort()) ? ServiceControllerStatus.Running : ServiceControllerStatus.Stopped;
             if (Pid(s) != 0 || s == "MelranexFileServer" && !StoppedHere(s) && Accepts(3831)) return ServiceControllerStatus.Running;
             return ServiceControllerStatus.Stopped;
         }
