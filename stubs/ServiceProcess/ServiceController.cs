@@ -1,7 +1,7 @@
 // Stand-in for the Windows service controller (System.ServiceProcess.ServiceController), which Mono lacks: the suite's
 // services run their built programs under Debian's mono-service (a lock file in $TMPDIR/melranex-services holds the
-// pid), the file server's stand-in as a plain program; SQL Server's state is read from its stand-in's port and its
-// start and stop are refused.
+// pid), the file server's stand-in as a plain program; SQL Server's state is read from its stand-in's port. A server
+// run by another program is not ended by Stop (see there).
 using System.ComponentModel;
 using System.Diagnostics;
 using System.IO;
@@ -39,18 +39,33 @@ namespace System.ServiceProcess
             if (Query() != ServiceControllerStatus.Stopped)
                 throw new InvalidOperationException("An instance of the service is already running.");
             string s = ServiceName(), exe = Program(s);
+            // A server let be on Stop (see there) that still answers counts as started again.
+            if (StoppedHere(s)) { File.Delete(LockFile(s)); if (Query() == ServiceControllerStatus.Running) return; }
             if (exe == null)
                 throw new InvalidOperationException("Cannot start service " + s + " on computer '.'.",
                     new Win32Exception(2, "The system cannot find the file specified"));
             Directory.CreateDirectory(LockDir);
+            // A lock file left behind (a service ended without its stop) would make mono-service exit at once.
             File.Delete(LockFile(s));
+            // A service runs on a display of its own that lives as long as it does (no desktop: nobody sees it).
             var psi = s == "MelranexFileServer"
                 ? new ProcessStartInfo("mono", "\"" + exe + "\"")
-                : new ProcessStartInfo("mono-service", "-l:\"" + LockFile(s) + "\" -d:\"" + Path.GetDirectoryName(exe) + "\" \"" + exe + "\"");
+                : new ProcessStartInfo("xvfb-run", "-a -s \"-screen 0 1280x1024x24 -noreset\" mono-service --no-daemon -l:\"" + LockFile(s) + "\" -d:\"" + Path.GetDirectoryName(exe) + "\" \"" + exe + "\"");
             psi.UseShellExecute = false;
+            psi.RedirectStandardInput = psi.RedirectStandardOutput = psi.RedirectStandardError = s != "MelranexFileServer";
             psi.WorkingDirectory = Path.GetDirectoryName(exe);
             using (Process p = Process.Start(psi))
-                if (s == "MelranexFileServer") File.WriteAllText(LockFile(s), p.Id + Environment.NewLine);
+            {
+                if (s == "MelranexFileServer") { File.WriteAllText(LockFile(s), p.Id + Environment.NewLine); return; }
+                p.StandardInput.Close();
+                p.StandardOutput.ReadToEndAsync();
+                p.StandardError.ReadToEndAsync();
+                // As the service control manager does: a program that ends before it runs is a failed start.
+                for (DateTime end = DateTime.UtcNow.AddSeconds(60); Pid(s) == 0; Thread.Sleep(250))
+                    if (p.HasExited || DateTime.UtcNow > end)
+                        throw new InvalidOperationException("Cannot start service " + s + " on computer '.'.",
+                            new Win32Exception(1053, "The service did not respond to the start or control request in a timely fashion"));
+            }
         }
 
         // Ends the service's program with SIGTERM (mono-service then calls the service's OnStop).
@@ -58,6 +73,9 @@ namespace System.ServiceProcess
         {
             string s = ServiceName();
             int pid = Query() == ServiceControllerStatus.Running ? Pid(s) : 0;
+            // A server's stand-in run by another program (the shared file server, the SQL Server stand-in of
+            // scripts/sqlserver.sh) is let be and counted stopped until the next Start.
+            if (pid == 0 && Query() == ServiceControllerStatus.Running) { Directory.CreateDirectory(LockDir); File.WriteAllText(LockFile(s), "stopped"); return; }
             if (pid == 0) throw new InvalidOperationException("Cannot stop " + s + " service on computer '.'.");
             using (Process kill = Process.Start(new ProcessStartInfo("kill", "-TERM " + pid) { UseShellExecute = false }))
                 kill.WaitForExit();
@@ -99,13 +117,19 @@ namespace System.ServiceProcess
                 throw new InvalidOperationException("Service " + name + " was not found on computer '.'.",
                     new Win32Exception(1060, "The specified service does not exist as an installed service"));
             if (s.StartsWith("MSSQL$", StringComparison.OrdinalIgnoreCase))
-                return Accepts(SqlPort()) ? ServiceControllerStatus.Running : ServiceControllerStatus.Stopped;
-            if (Pid(s) != 0 || s == "MelranexFileServer" && Accepts(3831)) return ServiceControllerStatus.Running;
+                return !StoppedHere(s) && Accepts(SqlPort()) ? ServiceControllerStatus.Running : ServiceControllerStatus.Stopped;
+            if (Pid(s) != 0 || s == "MelranexFileServer" && !StoppedHere(s) && Accepts(3831)) return ServiceControllerStatus.Running;
             return ServiceControllerStatus.Stopped;
         }
 
         static string LockDir => Path.Combine(Path.GetTempPath(), "melranex-services");
         static string LockFile(string service) => Path.Combine(LockDir, service + ".lock");
+
+        static bool StoppedHere(string service)
+        {
+            try { return File.ReadAllText(LockFile(service)).Trim() == "stopped"; }
+            catch (Exception) { return false; }
+        }
 
         // The pid in the service's lock file when that process still runs, else 0.
         static int Pid(string service)
