@@ -12,12 +12,8 @@ Public Class DVImportTests
         Start()
     End Sub
 
-    ' The session start as a caller runs it. The client's stored password is decrypted through the placeholder key,
-    ' which gives none and so no connection of its own: the test hands the session the connection the registry names.
+    ' The session start as a caller runs it: its connection from the client's settings.
     Private Shared Sub Start()
-        MainModule.objDB = New DBOperation.clsSQLDBOperation(SqlServerFixture.ConnectionString)
-        JalraVex.mainmodule.ConnectionString = SqlServerFixture.ConnectionString
-        GetType(OpenVault.frmOpenvault).Assembly.GetType("OpenVault.modOpenvault").GetField("objDB").SetValue(Nothing, MainModule.objDB)
         MainModule.Main(New String(0) {})
     End Sub
 
@@ -39,17 +35,13 @@ Public Class DVImportTests
             Invoke(f, "cmdPath_ButtonClick", f.cmdPath, Nothing)
         End Using
         ' the profile picked in the profile picker
-        f.PropProf.ProfileId = "PR0001"
+        Boxes.Find(Of LookUpEdit)(f, "lkpProfile").EditValue = "PR0001"
         f.cmdImport.PerformClick()
     End Sub
 
-    ' The repository dialog's choice of one place, idPath (namePath), as a user picks it.
+    ' The repository dialog's choice of one place, idPath (namePath), as a user picks it: its folders opened in the list.
     Private Shared Function Pick(ByVal idPath As String, ByVal namePath As String) As Action(Of OpenVault.frmOpenvault)
-        Return Sub(ov)
-                   ov.arrIDPath.Add(idPath)
-                   ov.arrNamePath.Add(namePath)
-                   ov.DialogResult = DialogResult.OK
-               End Sub
+        Return Sub(ov) VaultUser.Pick(ov, namePath.Split("\"c).Skip(1).ToArray)
     End Function
 
     ' The file a sent to the Invoices folder through the import dialog (SENDTODVSB), as the add-ins send it.
@@ -101,6 +93,9 @@ Public Class DVImportTests
         Assert.Contains("board minutes", previewed)
         Assert.Equal({"minutes.txt", "plan.txt"}, Files("FD00000001"))
         Assert.Equal(Text.Encoding.UTF8.GetBytes("site plan"), CType(SqlServerFixture.Scalar("SELECT DOCUMENT FROM CONTAINER WHERE FILENAME='plan.txt'"), Byte()))
+        ' The profile picked, with its index's value.
+        Assert.Equal({"PR0001", "REF-1"}, {CStr(SqlServerFixture.Scalar("SELECT PROFID FROM CONTAINER WHERE FILENAME='plan.txt'")),
+                     CStr(SqlServerFixture.Scalar("SELECT P.PROPERTYVALUE FROM FILEPROPERTIES P INNER JOIN CONTAINER C ON C.FILEID=P.FILEID WHERE C.FILENAME='plan.txt' AND P.PROPERTYID='PP0001'"))})
         SqlServerFixture.Scalar("DELETE FROM CONTAINER")
     End Sub
 
@@ -195,6 +190,8 @@ Public Class DVImportTests
         Assert.Equal({"DVVF", "1"}, reply.Take(2).ToArray)
         Assert.Equal(id, reply(3))
         Assert.Equal("terms of sale", File.ReadAllText(reply(2)))
+        ' Recorded where the add-ins' open reads it (GalbeRio FindViewFileXmlValue).
+        Assert.Equal(id, GalbeRio.ModMain.FindViewFileXmlValue(reply(2)))
         SqlServerFixture.Scalar("DELETE FROM CONTAINER")
     End Sub
     ' ADCO checks the picked document out and downloads it; ADCI files the edited copy as its new version; ADUC
