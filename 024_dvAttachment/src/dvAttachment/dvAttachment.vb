@@ -1308,7 +1308,7 @@ Public Class dvAttachment
                                 End If
                             End If
                             If blnAlreadyAdded = False Then
-                                AddUser(dt.Rows(i).Item("ATTACHMENTNAME"), dt.Rows(i).Item("ATTACHMENTID"))
+                                AddUser(dt.Rows(i).Item("ATTACHMENTNAME").ToString, dt.Rows(i).Item("ATTACHMENTID"))
                             End If
                         End If
                     Next

@@ -32,6 +32,8 @@ namespace DevExpress.XtraTab
         public Image Image { get; set; }
         public bool PageVisible { get => pageVisible; set { pageVisible = value; Owner?.SyncPages(); } }
         internal XtraTabControl Owner;
+        // Show brings the page to the front of its tab control (a control without tab headers switches pages so).
+        public new void Show() { base.Show(); if (Owner != null) Owner.SelectedTabPage = this; }
     }
 
     public class XtraTabPageCollection : Collection<XtraTabPage>
