@@ -112,7 +112,7 @@ Partial Class DVUserLog
         'dtUserLogEdit
         '
         Me.dtUserLogEdit.EditValue = Nothing
-        Me.dtUserLogEdit.Location = New System.Drawing.Point(93, 5)
+        Me.dtUserLogEdit.Location = New System.Drawing.Point(105, 5)
         Me.dtUserLogEdit.Name = "dtUserLogEdit"
         Me.dtUserLogEdit.Properties.Buttons.AddRange(New DevExpress.XtraEditors.Controls.EditorButton() {New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo)})
         Me.dtUserLogEdit.Properties.CalendarTimeProperties.Buttons.AddRange(New DevExpress.XtraEditors.Controls.EditorButton() {New DevExpress.XtraEditors.Controls.EditorButton()})
@@ -124,7 +124,7 @@ Partial Class DVUserLog
         '
         Me.lblDeleteLogs.Location = New System.Drawing.Point(5, 8)
         Me.lblDeleteLogs.Name = "lblDeleteLogs"
-        Me.lblDeleteLogs.Size = New System.Drawing.Size(83, 13)
+        Me.lblDeleteLogs.Size = New System.Drawing.Size(97, 13)
         Me.lblDeleteLogs.TabIndex = 14
         Me.lblDeleteLogs.Text = "Delete log before"
         '
@@ -183,7 +183,7 @@ Partial Class DVUserLog
         'btnDeleteUserLog
         '
         Me.btnDeleteUserLog.Enabled = False
-        Me.btnDeleteUserLog.Location = New System.Drawing.Point(194, 4)
+        Me.btnDeleteUserLog.Location = New System.Drawing.Point(206, 4)
         Me.btnDeleteUserLog.Name = "btnDeleteUserLog"
         Me.btnDeleteUserLog.Size = New System.Drawing.Size(65, 21)
         Me.btnDeleteUserLog.TabIndex = 13

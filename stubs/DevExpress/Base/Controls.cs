@@ -19,6 +19,12 @@ namespace DevExpress.XtraEditors
     {
         public static void Bind(Control c, AppearanceObject a) => a.Changed += (s, e) => a.ApplyTo(c);
         public static void Tip(Control c, string text) { ToolTipController.DefaultController.SetToolTip(c, text); foreach (Control child in c.Controls) Tip(child, text); }
+        // Mono's button leaves out its text when the button is less than the font's height plus 9 pixels high (a 21-pixel button): such a caption is drawn here.
+        public static void ShortText(ButtonBase b, PaintEventArgs e)
+        {
+            if (b.Text.Length == 0 || b.ClientSize.Height >= b.Font.Height + 9) return;
+            TextRenderer.DrawText(e.Graphics, b.Text, b.Font, b.ClientRectangle, b.Enabled ? b.ForeColor : SystemColors.GrayText, TextFormatFlags.HorizontalCenter | TextFormatFlags.VerticalCenter | TextFormatFlags.SingleLine);
+        }
         public static ButtonBorderStyle Border(BorderStyles b) => b == BorderStyles.NoBorder ? ButtonBorderStyle.None : b == BorderStyles.Style3D ? ButtonBorderStyle.Inset : ButtonBorderStyle.Solid;
     }
 
@@ -207,6 +213,7 @@ namespace DevExpress.XtraEditors
         DevExpress.XtraEditors.ViewInfo.BaseButtonViewInfo viewInfo;
         public DevExpress.XtraEditors.ViewInfo.BaseButtonViewInfo GetButtonViewInfo() => viewInfo ?? (viewInfo = new DevExpress.XtraEditors.ViewInfo.BaseButtonViewInfo(this));
         public DevExpress.Utils.Menu.IDXMenuManager MenuManager { get; set; }
+        protected override void OnPaint(PaintEventArgs pe) { base.OnPaint(pe); if (base.Image == null) Look.ShortText(this, pe); }
         protected override void OnHandleCreated(EventArgs e) { ApplyImage(); base.OnHandleCreated(e); }
         void ApplyImage()
         {

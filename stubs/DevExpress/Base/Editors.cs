@@ -293,6 +293,7 @@ namespace DevExpress.XtraEditors
         protected override void OnPaint(PaintEventArgs e)
         {
             base.OnPaint(e);
+            if (Image == null) Look.ShortText(this, e);
             if (Image != null || Text.Length > 0) return;
             var c = new Point(Width / 2, Height / 2);
             var g = e.Graphics; var br = Enabled ? SystemBrushes.ControlText : SystemBrushes.GrayText;
