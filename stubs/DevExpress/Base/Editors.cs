@@ -377,11 +377,12 @@ namespace DevExpress.XtraEditors
             Properties.RaiseCloseUp(this, e);
             var f = form; form = null;
             f.Hide(); f.Controls.Clear(); f.Dispose();
-            if (e.AcceptValue) ChangeEditValue(e.Value, true);
+            if (e.AcceptValue) AcceptPopupValue(e.Value);
             Properties.RaiseClosed(this, new ClosedEventArgs(mode));
             FocusInner();
         }
         public void CancelPopup() => ClosePopup(PopupCloseMode.Cancel);
+        protected virtual void AcceptPopupValue(object value) => ChangeEditValue(value, true);
         public event CancelEventHandler QueryPopUp { add => Properties.QueryPopUp += value; remove => Properties.QueryPopUp -= value; }
         public event EventHandler Popup { add => Properties.Popup += value; remove => Properties.Popup -= value; }
         public event CloseUpEventHandler CloseUp { add => Properties.CloseUp += value; remove => Properties.CloseUp -= value; }
@@ -414,6 +415,8 @@ namespace DevExpress.XtraEditors
         // A value typed or set that no item holds is still the combo box's value (an image combo box has no item then).
         public object SelectedItem { get { var i = SelectedIndex; return i >= 0 ? ItemList[i] : this is ImageComboBoxEdit ? null : EditValue; } set => SelectedIndex = ItemList.IndexOf(value); }
         protected virtual void RaiseSelected() => Properties.RaiseSelectedIndexChanged(this);
+        // An item the user picks in the list changes the selection as a set value does.
+        protected override void AcceptPopupValue(object value) { var old = SelectedIndex; base.AcceptPopupValue(value); if (old != SelectedIndex) RaiseSelected(); }
         protected override Control CreatePopupContent() => list = MakeList(ItemList, SelectedIndex, Properties.DropDownRows);
         protected internal override object PopupResult() => list != null && list.SelectedIndex >= 0 ? ItemValue(list.SelectedIndex) : EditValue;
         protected override void OnBoxTextChanged()
