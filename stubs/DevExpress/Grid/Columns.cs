@@ -63,6 +63,8 @@ namespace DevExpress.XtraGrid.Columns
             DgvColumn.Visible = visible && visibleIndex >= 0;
             if (DgvColumn.Visible) DgvColumn.DisplayIndex = Math.Min(visibleIndex, DgvColumn.DataGridView.Columns.Count - 1);
             DgvColumn.DataPropertyName = FieldName;
+            // the columns shown share the grid's width again
+            (View as Views.Grid.GridView)?.FitColumns();
         }
 
         internal DataGridViewColumn MakeDgvColumn(IList list)
