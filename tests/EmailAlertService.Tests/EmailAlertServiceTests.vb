@@ -63,11 +63,16 @@ Public Class EmailAlertServiceTests
             GetType(Email).GetMethod("OnStart", f).Invoke(service, New Object() {New String() {}})
             Assert.True(ArrivedWith("Subject: From the start"))
         Finally
-            Threading.Thread.Sleep(500)
-            For Each t As Reflection.FieldInfo In GetType(Email).GetFields(f).Where(Function(x) x.FieldType Is GetType(Threading.Timer))
-                CType(t.GetValue(service), Threading.Timer)?.Dispose()
+            ' The start's threads have made their timers; each timer is ended once a callback under way has returned.
+            For Each t As Reflection.FieldInfo In GetType(Email).GetFields(f).Where(Function(x) x.FieldType Is GetType(Threading.Thread))
+                CType(t.GetValue(service), Threading.Thread)?.Join()
             Next
-            CType(GetType(Email).Assembly.GetType("EmailAlertService.mainMod").GetField("timerIndex").GetValue(Nothing), Threading.Timer)?.Dispose()
+            For Each t As Threading.Timer In GetType(Email).GetFields(f).Where(Function(x) x.FieldType Is GetType(Threading.Timer)).Select(Function(x) CType(x.GetValue(service), Threading.Timer)).
+                    Concat({CType(GetType(Email).Assembly.GetType("EmailAlertService.mainMod").GetField("timerIndex").GetValue(Nothing), Threading.Timer)}).Where(Function(x) x IsNot Nothing)
+                Using done As New Threading.ManualResetEvent(False)
+                    If t.Dispose(done) Then done.WaitOne(60000)
+                End Using
+            Next
         End Try
     End Sub
 
