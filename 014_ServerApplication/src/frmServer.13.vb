@@ -1315,8 +1315,14 @@ Partial Public Class frmServer
 
     Private Sub FillDataExport()
         Try
-            ShowList(gdDataExport, gvDataExport, objDB.cmdDataTable("SELECT JOBID,JOBNAME,SOURCE,EXPORTTO,LASTFILEMODTIME FROM EXP_DATAEXPORTJOBS ORDER BY JOBNAME"),
-                     {"JOBNAME", "SOURCE", "EXPORTTO", "LASTFILEMODTIME"}, {My.Resources.GridCap_JobName, My.Resources.Grid_Cap_FileFrom, My.Resources.Cap_Location, My.Resources.GridCap_Last_Run})
+            Dim dt As DataTable = objDB.cmdDataTable("SELECT JOBID,JOBNAME,SOURCE,EXPORTTO,LASTFILEMODTIME FROM EXP_DATAEXPORTJOBS ORDER BY JOBNAME")
+            dt.Columns.Add("TASK", GetType(String), "'" & cmdSetExpSchedule.Text.Replace("'", "''") & "'")
+            ShowList(gdDataExport, gvDataExport, dt,
+                     {"JOBNAME", "SOURCE", "EXPORTTO", "LASTFILEMODTIME", "TASK"}, {My.Resources.GridCap_JobName, My.Resources.Grid_Cap_FileFrom, My.Resources.Cap_Location, My.Resources.GridCap_Last_Run, " "})
+            gvDataExport.OptionsBehavior.Editable = True
+            For Each gc As GridColumn In gvDataExport.Columns
+                gc.OptionsColumn.AllowEdit = gc.FieldName = "TASK"
+            Next
             btnEditDataExport.Enabled = gvDataExport.RowCount > 0
         Catch ex As Exception
             WriteLogServer(ex.ToString)

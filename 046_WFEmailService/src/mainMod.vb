@@ -1,7 +1,7 @@
 ''' <summary>
 ''' State shared by the background jobs: the connection string OnStart builds from the registry.
 ''' </summary>
-Module mainMod
+Public Module mainMod
     Public connectionString As String
 
     ''' <summary>A SELECT on db's connection; nameValues holds name, value, name, value ...</summary>

@@ -200,6 +200,8 @@ namespace DevExpress.XtraGrid.Views.Grid
             d.StandardTab = !OptionsNavigation.UseTabKey;
             if (!OptionsCustomization.AllowSort) foreach (DataGridViewColumn c in d.Columns) c.SortMode = DataGridViewColumnSortMode.NotSortable;
             if (d.ReadOnly) foreach (DataGridViewColumn c in d.Columns) c.ReadOnly = true;
+            // an editable view again: each column as its own options say (a check box column then ticks on click or space)
+            else foreach (DataGridViewColumn c in d.Columns) if (c.Tag is GridColumn g) c.ReadOnly = g.ReadOnly;
         }
 
         public event RowCellCustomDrawEventHandler CustomDrawCell;
