@@ -558,4 +558,15 @@ Partial Public Class frmAddProfile
         If e.Column.FieldName <> "DEFAULT VALUE" OrElse e.ListSourceRowIndex < 0 OrElse Not IsDate(e.Value) Then Exit Sub
         If dtProp.Rows(e.ListSourceRowIndex)("DATA TYPE").ToString.ToUpper(Cl_En) = "DATE" Then e.DisplayText = CDate(e.Value).ToShortDateString
     End Sub
+
+    ''' <summary>A changed cell (default value, Required, depends on) goes into its row of dtProp, which Save reads.</summary>
+    Private Sub gvAssgProp_CellValueChanged(sender As Object, e As DevExpress.XtraGrid.Views.Base.CellValueChangedEventArgs) Handles gvAssgProp.CellValueChanged
+        Dim row As DataRowView = TryCast(gvAssgProp.GetRow(e.RowHandle), DataRowView)
+        If row IsNot Nothing Then row.EndEdit()
+    End Sub
+
+    ''' <summary>The index chosen in Depends On goes into the row at once, as the Required box does.</summary>
+    Private Sub lkpDependsOn_EditValueChanged(sender As Object, e As EventArgs) Handles lkpDependsOn.EditValueChanged
+        gvAssgProp.PostEditor()
+    End Sub
 End Class

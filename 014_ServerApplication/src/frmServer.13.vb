@@ -1513,6 +1513,7 @@ Partial Public Class frmServer
                 lblStatus.Text = My.Resources.Digicert_Status1
             End If
             lblNoofcerts.Text = CStr(objDB.cmdExecuteScalar("SELECT COUNT(*) FROM CERTIFICATES C,USERMASTER U WHERE C.USERID=U.USERID AND STATUS=0 AND C.USERID<>'UR0000'", False))
+            If ServerSetting("SIGNINGINTERFACE") <> "" Then rdgSigningInterface.EditValue = CInt(ServerSetting("SIGNINGINTERFACE"))
         Catch ex As Exception
             WriteLogServer(ex.ToString)
             If Show_Error Then MessageBox.Show(ex.ToString)

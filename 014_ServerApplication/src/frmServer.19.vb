@@ -47,4 +47,29 @@ Partial Public Class frmServer
     Private Sub gvThemes_CustomDrawCell(sender As Object, e As DevExpress.XtraGrid.Views.Base.RowCellCustomDrawEventArgs) Handles gvThemes.CustomDrawCell
         If CStr(gvThemes.GetRowCellValue(e.RowHandle, "ActualSkinName")) = DevExpress.LookAndFeel.UserLookAndFeel.Default.SkinName Then e.Appearance.Font = New Font(e.Appearance.Font, FontStyle.Bold)
     End Sub
+
+    ''' <summary>The report export goes by a chosen profile: Export to is offered once one is chosen.</summary>
+    Private Sub cmbProfile_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbProfile.SelectedIndexChanged
+        btnExportTo.Enabled = cmbProfile.SelectedIndex >= 0
+    End Sub
+
+    ''' <summary>The signing interface the desktop client offers, kept with the server settings.</summary>
+    Private Sub rdgSigningInterface_SelectedIndexChanged(sender As Object, e As EventArgs) Handles rdgSigningInterface.SelectedIndexChanged
+        Try
+            If rdgSigningInterface.SelectedIndex >= 0 Then SaveServerSetting("SIGNINGINTERFACE", CStr(rdgSigningInterface.EditValue))
+        Catch ex As Exception
+            WriteLogServer(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>The e-mail log's group shows how many failed e-mails it lists, at the right of its caption.</summary>
+    Private Sub GroupControl2_Paint(sender As Object, e As PaintEventArgs) Handles GroupControl2.Paint
+        If dtEmailLog IsNot Nothing Then TextRenderer.DrawText(e.Graphics, CStr(dtEmailLog.Rows.Count), GroupControl2.Font, New Rectangle(0, 2, GroupControl2.Width - 8, 18), GroupControl2.ForeColor, TextFormatFlags.Right)
+    End Sub
+
+    ''' <summary>The About group shows the program's icon beside its title and version.</summary>
+    Private Sub grpAbout_Paint(sender As Object, e As PaintEventArgs) Handles grpAbout.Paint
+        If Me.Icon IsNot Nothing Then e.Graphics.DrawIcon(Me.Icon, New Rectangle(grpAbout.Width - 44, 26, 32, 32))
+    End Sub
 End Class

@@ -328,8 +328,7 @@ namespace DevExpress.XtraGrid.Views.Base
             d.CellBeginEdit += (s, e) =>
             {
                 if (GridControl?.MainViewCore != this) return; var c = new CancelEventArgs(); ShowingEditor?.Invoke(this, c); e.Cancel = c.Cancel;
-                var col = Columns.ForDgv(d.Columns[e.ColumnIndex]); if (col != null && col.ReadOnly) { e.Cancel = true; return; }
-                var item = c.Cancel ? null : EditorFor(e.RowIndex, col, true);
+                var col = Columns.ForDgv(d.Columns[e.ColumnIndex]); var item = c.Cancel ? null : EditorFor(e.RowIndex, col, true);
                 if (item == null || item is RepositoryItemCheckEdit) return;
                 e.Cancel = true; int r = e.RowIndex; d.BeginInvoke(new Action(() => ShowInplace(r, col, item)));
             };
@@ -364,6 +363,9 @@ namespace DevExpress.XtraGrid.Views.Base
                     try { ce.RaiseCheckedChanged(ed); } finally { editor = null; }
                 }
             };
+            // Mono toggles a check box cell in edit mode without marking it dirty: the tick (mouse or space) goes to the row as DevExpress posts it
+            d.MouseUp += (s, e) => { if (GridControl?.MainViewCore == this) d.BeginInvoke(new Action(() => CommitCheck(d))); };
+            d.KeyUp += (s, e) => { if (GridControl?.MainViewCore == this && e.KeyCode == Keys.Space) d.BeginInvoke(new Action(() => CommitCheck(d))); };
             d.RowValidating += (s, e) =>
             {
                 if (GridControl?.MainViewCore != this || ValidateRow == null || e.RowIndex >= d.Rows.Count || !d.IsCurrentRowDirty) return;
@@ -392,6 +394,13 @@ namespace DevExpress.XtraGrid.Views.Base
                 { e.Value = DisplayText(GetDataSourceRowIndex(e.RowIndex), col, v); e.FormattingApplied = true; }
                 FormatCell(e.RowIndex, col, e.CellStyle, v);
             };
+        }
+        void CommitCheck(DataGridView d)
+        {
+            var c = d.CurrentCell;
+            if (!(c is DataGridViewCheckBoxCell) || !d.IsCurrentCellInEditMode || Equals(c.FormattedValue, c.EditedFormattedValue) || !CheckChangeAllowed(d, Columns.ForDgv(d.Columns[c.ColumnIndex]))) return;
+            d.CommitEdit(DataGridViewDataErrorContexts.Commit); d.EndEdit();
+            (d.Rows[c.RowIndex].DataBoundItem as IEditableObject)?.EndEdit();
         }
         internal virtual void FormatCell(int h, GridColumn col, DataGridViewCellStyle style, object value) { }
         // A tick of a check box column goes first to its editor's EditValueChanging; a cancelled change leaves the cell as it was.
