@@ -1315,8 +1315,14 @@ Partial Public Class frmServer
 
     Private Sub FillDataExport()
         Try
-            ShowList(gdDataExport, gvDataExport, objDB.cmdDataTable("SELECT JOBID,JOBNAME,SOURCE,EXPORTTO,LASTFILEMODTIME FROM EXP_DATAEXPORTJOBS ORDER BY JOBNAME"),
-                     {"JOBNAME", "SOURCE", "EXPORTTO", "LASTFILEMODTIME"}, {My.Resources.GridCap_JobName, My.Resources.Grid_Cap_FileFrom, My.Resources.Cap_Location, My.Resources.GridCap_Last_Run})
+            Dim dt As DataTable = objDB.cmdDataTable("SELECT JOBID,JOBNAME,SOURCE,EXPORTTO,LASTFILEMODTIME FROM EXP_DATAEXPORTJOBS ORDER BY JOBNAME")
+            dt.Columns.Add("TASK", GetType(String), "'" & cmdSetExpSchedule.Text.Replace("'", "''") & "'")
+            ShowList(gdDataExport, gvDataExport, dt,
+                     {"JOBNAME", "SOURCE", "EXPORTTO", "LASTFILEMODTIME", "TASK"}, {My.Resources.GridCap_JobName, My.Resources.Grid_Cap_FileFrom, My.Resources.Cap_Location, My.Resources.GridCap_Last_Run, " "})
+            gvDataExport.OptionsBehavior.Editable = True
+            For Each gc As GridColumn In gvDataExport.Columns
+                gc.OptionsColumn.AllowEdit = gc.FieldName = "TASK"
+            Next
             btnEditDataExport.Enabled = gvDataExport.RowCount > 0
         Catch ex As Exception
             WriteLogServer(ex.ToString)
@@ -1507,6 +1513,7 @@ Partial Public Class frmServer
                 lblStatus.Text = My.Resources.Digicert_Status1
             End If
             lblNoofcerts.Text = CStr(objDB.cmdExecuteScalar("SELECT COUNT(*) FROM CERTIFICATES C,USERMASTER U WHERE C.USERID=U.USERID AND STATUS=0 AND C.USERID<>'UR0000'", False))
+            If ServerSetting("SIGNINGINTERFACE") <> "" Then rdgSigningInterface.EditValue = CInt(ServerSetting("SIGNINGINTERFACE"))
         Catch ex As Exception
             WriteLogServer(ex.ToString)
             If Show_Error Then MessageBox.Show(ex.ToString)
