@@ -63,15 +63,20 @@ Public Class EmailAlertServiceTests
             GetType(Email).GetMethod("OnStart", f).Invoke(service, New Object() {New String() {}})
             Assert.True(ArrivedWith("Subject: From the start"))
         Finally
-            ' The start's threads have made their timers; each timer is ended once a callback under way has returned.
+            ' The start's threads have made their timers; they are ended, then a callback under way (its flag False while
+            ' it runs) is waited for.
             For Each t As Reflection.FieldInfo In GetType(Email).GetFields(f).Where(Function(x) x.FieldType Is GetType(Threading.Thread))
                 CType(t.GetValue(service), Threading.Thread)?.Join()
             Next
             For Each t As Threading.Timer In GetType(Email).GetFields(f).Where(Function(x) x.FieldType Is GetType(Threading.Timer)).Select(Function(x) CType(x.GetValue(service), Threading.Timer)).
                     Concat({CType(GetType(Email).Assembly.GetType("EmailAlertService.mainMod").GetField("timerIndex").GetValue(Nothing), Threading.Timer)}).Where(Function(x) x IsNot Nothing)
-                Using done As New Threading.ManualResetEvent(False)
-                    If t.Dispose(done) Then done.WaitOne(60000)
-                End Using
+                t.Dispose()
+            Next
+            For Each name As String In {"blnReadEmailInQueue", "blnCheckdownService", "blnemailqueueimmediate"}
+                Dim flag As Reflection.FieldInfo = GetType(Email).GetField(name, f), deadline As Date = Now.AddSeconds(60)
+                Do While Not CBool(flag.GetValue(service)) AndAlso Now < deadline
+                    Threading.Thread.Sleep(50)
+                Loop
             Next
         End Try
     End Sub
