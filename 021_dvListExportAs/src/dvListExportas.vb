@@ -48,7 +48,7 @@ Public Class dvListExportas
     End Property
     Private Sub dvListExport_Resize(sender As Object, e As EventArgs) Handles Me.Resize
         Me.Height = 23
-        Me.Width = 39
+        Me.Width = 88
     End Sub
 
     Private Sub GridExport(gdPrint As DevExpress.XtraGrid.GridControl, ExportType As ExportType)

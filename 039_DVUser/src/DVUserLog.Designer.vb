@@ -134,7 +134,7 @@ Partial Class DVUserLog
         Me.dvExportConnectionLog.ExpandAll = False
         Me.dvExportConnectionLog.ExportFileName = "Melranex"
         Me.dvExportConnectionLog.GrdPrint = Me.gdUserLog
-        Me.dvExportConnectionLog.Location = New System.Drawing.Point(461, 5)
+        Me.dvExportConnectionLog.Location = New System.Drawing.Point(425, 5)
         Me.dvExportConnectionLog.Name = "dvExportConnectionLog"
         Me.dvExportConnectionLog.Size = New System.Drawing.Size(56, 22)
         Me.dvExportConnectionLog.TabIndex = 14

@@ -7,9 +7,10 @@ Public Class dvAttachment
     ''' <summary>
     ''' Next SRNO value. It is only ever incremented and is never reset, even by ClearAttachment, so
     ''' SRNO values are not reused within one control. As a Short it overflows on the 32768th add,
-    ''' and that add's row is already in the table when the catch logs the error.
+    ''' and that add's row is already in the table when the catch logs the error. It starts past the
+    ''' values 0 to 3 of the four image items, whose empty text a card with the same SRNO would show.
     ''' </summary>
-    Dim iconCounter As Short
+    Dim iconCounter As Short = 4
     Dim IconArrayMain As New ArrayList
     Private WithEvents objOpenVault As OpenVault.frmOpenvault
     Private WithEvents imgIcon As New DevExpress.XtraEditors.Repository.RepositoryItemImageComboBox

@@ -49,7 +49,7 @@ namespace DevExpress.XtraEditors
         {
             var p = Properties;
             grid = p.CreateGrid();
-            grid.Size = new Size(Math.Max(Width, Math.Max(p.PopupWidth, p.PopupFormSize.Width > 0 ? p.PopupFormSize.Width : 300)), p.PopupFormSize.Height > 0 ? p.PopupFormSize.Height : 200);
+            grid.Size = new Size(Math.Max(Width, Math.Max(p.PopupWidth, p.PopupFormSize.Width > 0 ? p.PopupFormSize.Width : 300)), Math.Max(p.PopupFormSize.Height > 0 ? p.PopupFormSize.Height : 200, p.PopupFormMinSize.Height > 0 ? p.PopupFormMinSize.Height : 100)); // an unset minimum size is the lookup's default 100 pixels
             if (p.PopupView.Columns.Count == 0) p.PopulateViewColumns();
             grid.MainView = p.PopupView;
             grid.DataSource = p.DataSource;
