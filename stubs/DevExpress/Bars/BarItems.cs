@@ -287,7 +287,8 @@ namespace DevExpress.XtraBars
             Control c = (Control)edit?.CreateEditor() ?? new TextBox();
             c.Width = Width > 0 ? Width : 100;
             var h = new ToolStripControlHost(c) { AutoSize = false, Width = c.Width };
-            if (c is DevExpress.XtraEditors.BaseEdit be) { be.EditValue = value; be.EditValueChanged += (s, e) => EditValue = be.EditValue; }
+            // the editors of one repository item share its EditValueChanged: only this view's own change is taken
+            if (c is DevExpress.XtraEditors.BaseEdit be) { be.EditValue = value; be.EditValueChanged += (s, e) => { if (s == be) EditValue = be.EditValue; }; }
             else { c.Text = value?.ToString(); c.TextChanged += (s, e) => EditValue = c.Text; }
             return h;
         }
