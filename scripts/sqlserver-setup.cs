@@ -57,6 +57,8 @@ key.SetValue("InstallDBbyUs", "True");
 key.SetValue("FileStreamExist", "True");
 // The language the installer was run in (the alert service, 002, starts its timers only when it is set).
 key.SetValue("LNCULTURE", "en-US");
+// The OCR service on, as setup's installer (014 fmrser) leaves it: Start all starts it then.
+if (key.GetValue("OCRService") == null) key.SetValue("OCRService", "True");
 // The proxy settings setup leaves empty (no proxy chosen yet: the Proxy tab falls back to its second option).
 foreach (var v in new[] { "PxSetting", "PxIP", "PxPort", "PxUser", "PxPwd" })
     if (key.GetValue(v) == null) key.SetValue(v, "");

@@ -322,7 +322,8 @@ Partial Public Class frmServer
 
     ''' <summary>
     ''' Puts a picture editor on the four action columns so a click on an image runs the matching
-    ''' handler. The handlers find their service from the focused row, not from the sender.
+    ''' handler. The handlers find their service from the focused row, not from the sender. Each is wired
+    ''' here only (a Handles clause as well ran it twice, the second time with no row focused).
     ''' </summary>
     Private Sub gvServices_CustomRowCellEdit(ByVal sender As System.Object, ByVal e As DevExpress.XtraGrid.Views.Grid.CustomRowCellEditEventArgs) Handles gvServices.CustomRowCellEdit
         Try
@@ -408,6 +409,12 @@ Partial Public Class frmServer
             WriteLogServer(ex.ToString)
             If Show_Error Then MessageBox.Show(ex.ToString)
         End Try
+    End Sub
+
+    ''' <summary>Refresh under the services grid: the rows and the tray icon read the services' state again.</summary>
+    Private Sub SimpleButton9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SimpleButton9.Click
+        RefreshIcon()
+        service_status()
     End Sub
     ''' <summary>
     ''' Calls must come in pairs: a True call creates the processing form and a later False call

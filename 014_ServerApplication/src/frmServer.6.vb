@@ -464,7 +464,7 @@ Partial Public Class frmServer
     ''' Starts the service on the focused grid row and updates that row's cells. Then it refreshes
     ''' the commands, the tab state and the database object.
     ''' </summary>
-    Private Sub btnStart_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnStart.Click
+    Private Sub btnStart_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             WaitCursor()
             ' A row already showing Running is skipped. With no focused row the cell value is

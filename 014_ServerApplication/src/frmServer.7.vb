@@ -226,7 +226,7 @@ Partial Public Class frmServer
     ''' Asks for confirmation, stops the service of the focused row and marks its grid row stopped,
     ''' then rebuilds the icons, the visible pages and the status.
     ''' </summary>
-    Private Sub btnStop_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnStop.Click
+    Private Sub btnStop_Click(ByVal sender As Object, ByVal e As EventArgs)
         Try
             ' A service that is already stopped is left alone, with no prompt and no refresh.
             If (gvServices.GetFocusedRowCellValue("Status").ToString = My.Resources.ServiceStatus_Stopped) Then

@@ -156,7 +156,8 @@ namespace System.ServiceProcess
                 case "MelranexFileServer": rel = "stubs/FileServer/bin/{0}/net48/FileServer.exe"; break;
                 default: return null;
             }
-            for (string dir = Path.GetDirectoryName(typeof(ServiceController).Assembly.Location); dir != null; dir = Path.GetDirectoryName(dir))
+            // (the assembly's own place, also when a test runner runs a shadow copy of it)
+            for (string dir = Path.GetDirectoryName(new Uri(typeof(ServiceController).Assembly.CodeBase).LocalPath); dir != null; dir = Path.GetDirectoryName(dir))
                 if (Directory.Exists(Path.Combine(dir, "stubs", "ServiceProcess")))
                 {
                     foreach (string cfg in new[] { "Debug", "Release" })

@@ -19,17 +19,6 @@ Public Class GridClicksArchiveTests
         SqlServerFixture.Scalar("DELETE FROM USERMASTER WHERE USERID IN ('UR0001','UR0102'); INSERT INTO USERMASTER (USERID,USERNAME,FULLNAME,DELFLAG,ACTIVE,AUTHENTICATION,READONLYUSER) VALUES ('UR0001','ADMIN','Administrator','1',1,0,0),('UR0102','jane','Jane Doe','1',1,0,0)")
     End Sub
 
-    ' A mouse click at the middle of a cell of the grid's table.
-    Private Shared Sub ClickCell(ByVal gd As GridControl, ByVal row As Integer, ByVal field As String)
-        Dim d As DataGridView = gd.Controls.OfType(Of DataGridView)().First
-        Dim r As System.Drawing.Rectangle = d.GetCellDisplayRectangle(d.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.DataPropertyName = field).Index, row, False)
-        Dim m As New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
-        For Each ev As String In {"OnMouseDown", "OnMouseClick", "OnMouseUp"}
-            GetType(Control).GetMethod(ev, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(d, {m})
-        Next
-        Application.DoEvents()
-    End Sub
-
     <Fact>
     Public Sub ArchiveMovesTheOldFilesOfAPolicyToItsFolder()
         SqlServerFixture.Scalar("DELETE FROM ARC_POLICY; DELETE FROM CONTAINER WHERE FILEID IN ('FL00000911','FL00000912'); DELETE FROM PROFILE WHERE PROFILEID='PR0911'; INSERT INTO PROFILE (PROFILEID,PROFILENAME) VALUES ('PR0911','Invoices')")

@@ -44,6 +44,17 @@ Friend Module ServerWindow
         Return Enumerable.Range(0, gv.RowCount).Select(Function(i) CStr(gv.GetRowCellValue(i, col))).ToList
     End Function
 
+    ' A mouse click at the middle of a cell of the grid's table.
+    Friend Sub ClickCell(ByVal gd As DevExpress.XtraGrid.GridControl, ByVal row As Integer, ByVal field As String)
+        Dim d As DataGridView = gd.Controls.OfType(Of DataGridView)().First
+        Dim r As System.Drawing.Rectangle = d.GetCellDisplayRectangle(d.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.DataPropertyName = field).Index, row, False)
+        Dim m As New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
+        For Each ev As String In {"OnMouseDown", "OnMouseClick", "OnMouseUp"}
+            GetType(Control).GetMethod(ev, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(d, {m})
+        Next
+        Application.DoEvents()
+    End Sub
+
     Friend Sub Click(ByVal f As Control, ByVal button As String)
         Boxes.Find(Of SimpleButton)(f, button).PerformClick()
         Application.DoEvents()

@@ -32,7 +32,7 @@ namespace DevExpress.Utils
         public ImageCollectionStreamer ImageStream
         {
             get => stream;
-            set { stream = value; list.Images.Clear(); for (int i = 0; i < (value?.Count ?? 0); i++) list.Images.Add(new Bitmap(list.ImageSize.Width, list.ImageSize.Height)); }
+            set { stream = value; Images.Clear(); for (int i = 0; i < (value?.Count ?? 0); i++) Images.AddBlank(); }
         }
         public Size ImageSize { get => list.ImageSize; set => list.ImageSize = value; }
         public Color TransparentColor { get => list.TransparentColor; set => list.TransparentColor = value; }
@@ -46,20 +46,44 @@ namespace DevExpress.Utils
     public class Images : IEnumerable
     {
         readonly ImageList list;
+        // the blank images by index, with the key names given to them (a grid draws such a picture as its name says)
+        readonly Dictionary<int, string> blanks = new Dictionary<int, string>();
         internal Images(ImageList list) { this.list = list; }
         public int Count => list.Images.Count;
-        public Image this[int index] { get => list.Images[index]; set => list.Images[index] = value; }
+        public Image this[int index]
+        {
+            get { var i = list.Images[index]; if (blanks.TryGetValue(index, out string key)) i.Tag = new BlankImage(key); return i; }
+            set { blanks.Remove(index); list.Images[index] = value; }
+        }
+        internal void AddBlank() { blanks[Count] = ""; list.Images.Add(new Bitmap(list.ImageSize.Width, list.ImageSize.Height)); }
         public Image this[string key] => list.Images[key];
         public int Add(Image image) { list.Images.Add(image); return Count - 1; }
         public int Add(Image image, string key) { list.Images.Add(key, image); return Count - 1; }
         public void SetKeyName(int index, string key)
         {
-            while (Count <= index) list.Images.Add(new Bitmap(list.ImageSize.Width, list.ImageSize.Height));
+            while (Count <= index) AddBlank();
             list.Images.SetKeyName(index, key);
+            if (blanks.ContainsKey(index)) blanks[index] = key ?? "";
         }
-        public void Clear() => list.Images.Clear();
+        public void Clear() { blanks.Clear(); list.Images.Clear(); }
         public IEnumerator GetEnumerator() => list.Images.GetEnumerator();
         public static implicit operator ImageList.ImageCollection(Images images) => images?.list.Images;
+    }
+
+    // What a blank image of an image collection stands for: the sign its key name says (the form's resources lack the picture).
+    internal sealed class BlankImage
+    {
+        internal BlankImage(string key) { Key = key; }
+        internal string Key { get; }
+        internal string Sign
+        {
+            get
+            {
+                string k = Key.ToLowerInvariant();
+                return k.Contains("play") ? "\u25B6" : k.Contains("stop") ? "\u25A0" : k.Contains("refresh") || k.Contains("restart") ? "\u21BB" : k.Contains("gear") ? "\u2699" : null;
+            }
+        }
+        internal bool Disabled => Key.IndexOf("dis", StringComparison.OrdinalIgnoreCase) >= 0 || Key.IndexOf("diab", StringComparison.OrdinalIgnoreCase) >= 0;
     }
 
     public enum ToolTipIconSize { Small, Large }

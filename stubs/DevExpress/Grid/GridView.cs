@@ -220,6 +220,16 @@ namespace DevExpress.XtraGrid.Views.Grid
             {
                 if (GridControl?.MainViewCore != this || e.ColumnIndex < 0) return;
                 var col = Columns.ForDgv(d.Columns[e.ColumnIndex]); if (col == null) return;
+                // a column that shows no caption has an empty header; a blank picture (its resource absent) is drawn as the
+                // sign its image name says (play, stop, refresh, gear), greyed when the name marks it disabled
+                if (e.RowIndex < 0 && !col.OptionsColumn.ShowCaption) { e.Paint(e.CellBounds, e.PaintParts & ~DataGridViewPaintParts.ContentForeground); e.Handled = true; return; }
+                if (e.RowIndex >= 0 && CustomDrawCell == null && e.Value is Image im && im.Tag is BlankImage blank && blank.Sign != null)
+                {
+                    e.Paint(e.CellBounds, e.PaintParts & ~DataGridViewPaintParts.ContentForeground); e.Handled = true;
+                    bool sel = (e.State & DataGridViewElementStates.Selected) != 0;
+                    TextRenderer.DrawText(e.Graphics, blank.Sign, e.CellStyle.Font, e.CellBounds, blank.Disabled ? SystemColors.GrayText : sel ? e.CellStyle.SelectionForeColor : e.CellStyle.ForeColor, TextFormatFlags.HorizontalCenter | TextFormatFlags.VerticalCenter | TextFormatFlags.NoPadding);
+                    return;
+                }
                 if (e.RowIndex < 0)
                 {
                     if (CustomDrawColumnHeader == null) return;
@@ -240,6 +250,12 @@ namespace DevExpress.XtraGrid.Views.Grid
                     else TextRenderer.DrawText(e.Graphics, c.DisplayText, a.Font, e.CellBounds, sel ? e.CellStyle.SelectionForeColor : a.ForeColor, TextFormatFlags.VerticalCenter | TextFormatFlags.Left | TextFormatFlags.EndEllipsis);
                     e.Handled = true;
                 }
+            };
+            // such a picture's tool tip is its column's caption
+            d.CellToolTipTextNeeded += (s, e) =>
+            {
+                if (GridControl?.MainViewCore != this || e.RowIndex < 0 || e.ColumnIndex < 0 || !(d.Rows[e.RowIndex].Cells[e.ColumnIndex].Value is Image im && im.Tag is BlankImage)) return;
+                e.ToolTipText = Columns.ForDgv(d.Columns[e.ColumnIndex])?.Caption ?? "";
             };
             d.ClientSizeChanged += (s, e) => FitColumns();
             d.Scroll += (s, e) => { if (GridControl?.MainViewCore != this) return; if (e.ScrollOrientation == ScrollOrientation.HorizontalScroll) LeftCoordChanged?.Invoke(this, EventArgs.Empty); };

@@ -124,6 +124,14 @@ namespace DevExpress.XtraGrid.Views.Base
             d.Controls.Add(ed); ed.Focus();
             ShownEditor?.Invoke(this, EventArgs.Empty);
         }
+        // A picture cell has no editing control of its own (the grid begins no edit there): a click goes to its picture editor's
+        // Click, as DevExpress passes the mouse click on to the editor it opens (nothing to edit there, so none is shown).
+        void ClickPicture(int h, GridColumn col)
+        {
+            var c = new CancelEventArgs(); ShowingEditor?.Invoke(this, c);
+            if (c.Cancel || col == null || !(EditorFor(h, col, true) is RepositoryItemPictureEdit item)) return;
+            Dgv.BeginInvoke(new Action(() => { using (var ed = item.CreateEditor()) { ed.EditValue = GetRowCellValue(h, col); item.RaiseClick(ed); } }));
+        }
         internal void CloseInplace(bool post)
         {
             var ed = editor; if (ed == null) return;
@@ -332,7 +340,7 @@ namespace DevExpress.XtraGrid.Views.Base
                 if (item == null || item is RepositoryItemCheckEdit) return;
                 e.Cancel = true; int r = e.RowIndex; d.BeginInvoke(new Action(() => ShowInplace(r, col, item)));
             };
-            d.CellClick += (s, e) => { if (GridControl?.MainViewCore == this && e.RowIndex >= 0 && e.ColumnIndex >= 0 && !d.ReadOnly && !d.Columns[e.ColumnIndex].ReadOnly && !(d.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn)) d.BeginEdit(true); };
+            d.CellClick += (s, e) => { if (GridControl?.MainViewCore == this && e.RowIndex >= 0 && e.ColumnIndex >= 0 && !d.ReadOnly && !d.Columns[e.ColumnIndex].ReadOnly && !(d.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn)) { if (d.Columns[e.ColumnIndex] is DataGridViewImageColumn) ClickPicture(e.RowIndex, Columns.ForDgv(d.Columns[e.ColumnIndex])); else d.BeginEdit(true); } };
             d.CurrentCellChanged += (s, e) => { if (editor != null) CloseInplace(true); };
             d.EditingControlShowing += (s, e) => { if (GridControl?.MainViewCore == this) ShownEditor?.Invoke(this, EventArgs.Empty); };
             d.Scroll += (s, e) => { if (editor != null) CloseInplace(true); };

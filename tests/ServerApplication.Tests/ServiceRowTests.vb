@@ -1,0 +1,48 @@
+Imports DevExpress.XtraGrid
+Imports DevExpress.XtraGrid.Views.Grid
+Imports Server_Application
+
+' The Services tab's own buttons of a service's row, clicked as a user clicks them: the alert service (002) runs under
+' mono-service through the service-controller stand-in.
+<Collection("db")>
+Public Class ServiceRowTests
+    Private Shared ReadOnly LockFile As String = Path.Combine(Path.GetTempPath(), "melranex-services", "MelranexAlerts.lock")
+
+    Public Sub New(fx As SqlServerFixture)
+        Connect(fx)
+        GalbeRio.ModMain.show_error = False
+    End Sub
+
+    Private Shared Function Runs() As Boolean
+        Dim pid As Integer
+        Return File.Exists(LockFile) AndAlso Integer.TryParse(File.ReadAllText(LockFile).Trim, pid) AndAlso Directory.Exists("/proc/" & pid)
+    End Function
+
+    Private Shared Function Status(ByVal name As String) As String
+        Return New Resources.ResourceManager("Server_Application.Resources", GetType(frmServer).Assembly).GetString(name)
+    End Function
+
+    <Fact>
+    Public Sub RowStopThenStartActsOnItsServiceAndTheGridShowsIt()
+        Dim f As New frmServer
+        f.Show()
+        Dim gd As GridControl = Boxes.Find(Of GridControl)(f, "gcServices")
+        Dim gv As GridView = CType(gd.MainView, GridView)
+        Dim row As Integer = Rows(gv, "Tag").IndexOf("ALERT")
+        Try
+            ClickCell(gd, row, "Start")
+            Assert.True(Runs())
+            Using b As New Boxes(DialogResult.Yes)
+                ClickCell(gd, row, "Stopped")
+            End Using
+            Assert.False(Runs())
+            Assert.Equal(Status("ServiceStatus_Stopped"), CStr(gv.GetRowCellValue(row, "Status")))
+            ClickCell(gd, row, "Start")
+            Assert.True(Runs())
+            Assert.Equal(Status("ServiceStatus_Running"), CStr(gv.GetRowCellValue(row, "Status")))
+        Finally
+            If Runs() Then Process.Start("kill", File.ReadAllText(LockFile).Trim).WaitForExit()
+            f.Dispose()
+        End Try
+    End Sub
+End Class
