@@ -508,7 +508,7 @@ namespace EvlaVia
 
 
                 //region handling of mapped folder
-                if (ViewState["ProfileProperty"] != null)
+                if (ViewState["ProfileProperty"] != null && ((DataTable)ViewState["ProfileProperty"]).Rows.Count > 0)
                 {
                     dtF = (DataTable)ViewState["ProfileProperty"];
                     string strProfileID = dtF.Rows[0]["PROFILEID"].ToString();
@@ -800,7 +800,7 @@ namespace EvlaVia
                 PARAM.Add("ORDERINDEX");
                 VAL.Add(DBNull.Value);
                 PARAM.Add("PROFILEID");
-                VAL.Add(cmbProfile.Value.ToString());
+                VAL.Add(Convert.ToString(cmbProfile.Value));
 
                 PARAM.Add("PROPERTYIDS"); //PROPERTYIDS
                 PARAM.Add("PROPERTYVALS");
@@ -809,7 +809,7 @@ namespace EvlaVia
                     dtFolder = (DataTable)ViewState["ProfileProperty"];
 
                     
-                    if (dtFolder.Rows[0]["ISEXTERNAL"].ToString() == "True")
+                    if (dtFolder.Rows.Count > 0 && dtFolder.Rows[0]["ISEXTERNAL"].ToString() == "True")
                     {
                         DataTable dtPropValues = GetFileProfilePropertiesExternal();
                         dtFolder = new ClsProfile().GetProfilePropertiesGridValues_External(GrdProfileProps, dtFolder, ref dtPropValues);
@@ -2658,7 +2658,7 @@ namespace EvlaVia
                 }
                 ClsProfile objProf = new ClsProfile() { blnShowDynProp = true, blnFillInherited = true, blndynamicfilename = true };
                 DataTable[] DS2 = objProf.GetProfilePropertiesDBValues(PROFILEID, ParentID, true);
-                if (DS2[0].Rows[0]["ISEXTERNAL"].ToString() == "True")
+                if (DS2[0].Rows.Count > 0 && DS2[0].Rows[0]["ISEXTERNAL"].ToString() == "True")
                     ExternalProfile.Value = "True";
                 else
                     ExternalProfile.Value = "False";

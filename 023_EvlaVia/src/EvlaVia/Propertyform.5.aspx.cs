@@ -109,9 +109,7 @@ public partial class PropertyForm : System.Web.UI.Page
             ClsProfile objProfile = new ClsProfile();
             DataTable[] dttemp = objProfile.GetFileFolderProfilePropertiesDBValues(FID);
 
-            // Rows[0] is read without checking the count, so a profile with no properties throws
-            // here and the catch block reports it.
-            if (dttemp[0].Rows[0]["ISEXTERNAL"].ToString() == "True")
+            if (dttemp[0].Rows.Count > 0 && dttemp[0].Rows[0]["ISEXTERNAL"].ToString() == "True")
                 ExternalProfile.Value = "True";
             else
                 ExternalProfile.Value = "False";

@@ -146,7 +146,7 @@ namespace EvlaVia
                             TxtPropValue.Text = ((DataRowView)GrdRow.DataItem)["DEFAULTVALUE"].ToString();
                         }
                         TxtPropValue.Visible = true;
-                        TxtPropValue.DropDownStyle = DropDownStyle.DropDownList;
+                        TxtPropValue.DropDownStyle = DropDownStyle.DropDown;
 
                         if (((DataRowView)GrdRow.DataItem).DataView[GrdRow.RowIndex].Row["DYNAMIC_TAGS"].ToString() != "" && ((DataRowView)GrdRow.DataItem).DataView[GrdRow.RowIndex].Row["LOCKED"].ToString() == "True" && !Common.IsAdmin(clsAppSetting.ApplicationSetting.UserID))
                         {
