@@ -69,8 +69,8 @@ namespace EvlaVia.Tests
             const string url = "PropertyForm.aspx?FID=FL00000901";
             string indexes = Post(url, Get(url), new Dictionary<string, string> { { "__EVENTARGUMENT", "Indexes" } });
             Assert.Matches("<option value=\"PF0091\" selected=\"selected\">\\s*Invoice", indexes);
-            Assert.Matches("TxtPropValue\"[^>]*>\\s*<option value=\"4711\" selected", indexes);
-            Assert.Matches("TxtPropValue\"[^>]*>\\s*<option value=\"ACME\" selected", indexes);
+            Assert.Matches("value=\"4711\"[^>]*name=\"[^\"]*TxtPropValue\"", indexes);
+            Assert.Matches("value=\"ACME\"[^>]*name=\"[^\"]*TxtPropValue\"", indexes);
         }
 
         [Fact]
