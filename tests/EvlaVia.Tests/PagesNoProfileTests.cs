@@ -11,11 +11,11 @@ namespace EvlaVia.Tests
         public PagesNoProfileTests(SiteFixture site) : base(site, hidden: true)
         {
             // a cabinet without a profile, a document in it, and a profile "Quote" with the text index Reference
-            if (Sql("SELECT COUNT(*) FROM PROFILE WHERE PROFILEID = 'PF0371'").ToString() == "0")
+            if (Sql("SELECT COUNT(*) FROM PROFILE WHERE PROFILEID = 'PF0372'").ToString() == "0")
                 foreach (string sql in new[] {
-                    "INSERT INTO PROFILE (PROFILEID, PROFILENAME, PROFILEDESC) VALUES ('PF0371', 'Quote', 'Quotes')",
-                    "INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE, PROPERTYDESC) VALUES ('PR0371', 'Reference', 'Text', 'Reference')",
-                    "INSERT INTO PROFILEPROPERTIES (PROFILEID, PROPERTYID, ORDERNO, REQUIREDFIELD, SEQUENCE) VALUES ('PF0371', 'PR0371', 1, 0, 1)",
+                    "INSERT INTO PROFILE (PROFILEID, PROFILENAME, PROFILEDESC) VALUES ('PF0372', 'Quote', 'Quotes')",
+                    "INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE, PROPERTYDESC) VALUES ('PR0372', 'Reference', 'Text', 'Reference')",
+                    "INSERT INTO PROFILEPROPERTIES (PROFILEID, PROPERTYID, ORDERNO, REQUIREDFIELD, SEQUENCE) VALUES ('PF0372', 'PR0372', 1, 0, 1)",
                     "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERDESC, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('FD00000371', 'Loose', 'No profile', '0', GETDATE(), GETDATE(), 'UR0001', 1, 1, 'N')",
                     "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000371', 'quote37.txt', 'Quote', 'FD00000371', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x68656C6C6F, 'N')" })
                     Sql(sql);
@@ -40,11 +40,11 @@ namespace EvlaVia.Tests
             const string url = "PropertyForm.aspx?FID=FL00000371";
             string form = Post(url, Get(url), "__EVENTARGUMENT", "Indexes");
             Assert.DoesNotContain("There is no row at position 0.", form);
-            form = Post(url, form, "__EVENTARGUMENT", "Fill_ProfileProperty##PF0371", "cmbProfile", "PF0371");
+            form = Post(url, form, "__EVENTARGUMENT", "Fill_ProfileProperty##PF0372", "cmbProfile", "PF0372");
             // the editor is a box to type into (offering the index's listed values), not an empty list
             Assert.Matches("<input type=\"text\"[^>]*name=\"[^\"]*TxtPropValue\"", form);
-            Post(url, form, "__EVENTARGUMENT", "PerformSave##0##0##1##0", "cmbProfile", "PF0371", "GrdProfileProps$ctl01$TxtPropValue", "Q-37-0042", "txtName", "quote37.txt", "txtDesc", "Quote");
-            Assert.Equal("Q-37-0042", Sql("SELECT PROPERTYVALUE FROM FILEPROPERTIES WHERE FILEID = 'FL00000371' AND PROPERTYID = 'PR0371'"));
+            Post(url, form, "__EVENTARGUMENT", "PerformSave##0##0##1##0", "cmbProfile", "PF0372", "GrdProfileProps$ctl01$TxtPropValue", "Q-37-0042", "txtName", "quote37.txt", "txtDesc", "Quote");
+            Assert.Equal("Q-37-0042", Sql("SELECT PROPERTYVALUE FROM FILEPROPERTIES WHERE FILEID = 'FL00000371' AND PROPERTYID = 'PR0372'"));
         }
 
         [Fact]
