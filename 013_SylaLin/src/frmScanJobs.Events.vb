@@ -93,11 +93,7 @@ Partial Public Class frmScanJobs
 
     ''' <summary>Ticks or unticks every barcode of the picker.</summary>
     Private Sub chkselbrdcode_CheckedChanged(sender As Object, e As EventArgs) Handles chkselbrdcode.CheckedChanged
-        If Not chkselbrdcode.Focused Then Exit Sub
-        gvbarcode.CloseEditor()
-        For Each r As DataRow In dtBarcode.Rows
-            r("BARBLN") = chkselbrdcode.Checked
-        Next
+        TickAll(chkselbrdcode, gvbarcode, dtBarcode, "BARBLN")
     End Sub
 
     ''' <summary>
@@ -125,11 +121,7 @@ Partial Public Class frmScanJobs
 
     ''' <summary>Ticks or unticks every ADR template of the picker.</summary>
     Private Sub chkseladr_CheckedChanged(sender As Object, e As EventArgs) Handles chkseladr.CheckedChanged
-        If Not chkseladr.Focused Then Exit Sub
-        gvadr.CloseEditor()
-        For Each r As DataRow In dtADR.Rows
-            r("ADRBLN") = chkseladr.Checked
-        Next
+        TickAll(chkseladr, gvadr, dtADR, "ADRBLN")
     End Sub
 
     ''' <summary>The match percentage goes with the templates picked.</summary>
@@ -246,3 +238,15 @@ Partial Public Class frmScanJobs
         If blnedit AndAlso blnshowbarcode AndAlso chkAdvBarcd.Checked Then lkpProfileBarcode.EditValue = lkpProfile.EditValue
     End Sub
 End Class
+
+''' <summary>The pickers' "select all" box of the scan-job dialogs (frmScanJobs, frmScanSettings).</summary>
+Friend Module ScanPickers
+    ''' <summary>Ticks or unticks every row of a picker (its check column) when the user clicks the box.</summary>
+    Sub TickAll(ByVal check As DevExpress.XtraEditors.CheckEdit, ByVal view As DevExpress.XtraGrid.Views.Grid.GridView, ByVal rows As DataTable, ByVal column As String)
+        If Not check.Focused Then Exit Sub
+        view.CloseEditor()
+        For Each r As DataRow In rows.Rows
+            r(column) = check.Checked
+        Next
+    End Sub
+End Module

@@ -158,19 +158,11 @@ Partial Public Class frmScanSettings
     End Sub
 
     Private Sub chkSelBrcd_CheckedChanged(sender As Object, e As EventArgs) Handles chkSelBrcd.CheckedChanged
-        If Not chkSelBrcd.Focused Then Exit Sub
-        gvbarcode.CloseEditor()
-        For Each r As DataRow In dtBarcode.Rows
-            r("BARBLN") = chkSelBrcd.Checked
-        Next
+        TickAll(chkSelBrcd, gvbarcode, dtBarcode, "BARBLN")
     End Sub
 
     Private Sub chkSelADR_CheckedChanged(sender As Object, e As EventArgs) Handles chkSelADR.CheckedChanged
-        If Not chkSelADR.Focused Then Exit Sub
-        gvADR.CloseEditor()
-        For Each r As DataRow In dtADR.Rows
-            r("ADRBLN") = chkSelADR.Checked
-        Next
+        TickAll(chkSelADR, gvADR, dtADR, "ADRBLN")
     End Sub
 
     ''' <summary>The match percentage goes with the ADR templates picked ("ids&lt;percent").</summary>
