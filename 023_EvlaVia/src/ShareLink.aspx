@@ -23,7 +23,7 @@
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
-  <dx:ASPxLoadingPanel ID="lpShared" runat="server" />
+  <dx:ASPxLoadingPanel ID="lpShared" runat="server" ClientInstanceName="_lpShared" />
   <dx:ASPxGlobalEvents ID="ASPxGlobalEvents1" runat="server" />
   <dx:ASPxHiddenField ID="xlsSize" runat="server" />
   <asp:HiddenField ID="hdnshowdocviewer" runat="server" />

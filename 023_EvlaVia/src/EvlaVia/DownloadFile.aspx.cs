@@ -256,7 +256,7 @@ namespace EvlaVia
             {
                 return false;
             }
-            string baseDir = Path.GetFullPath(Server.MapPath("Temp")).TrimEnd('\\', '/') + "\\";
+            string baseDir = Path.GetFullPath(Server.MapPath("Temp")).TrimEnd('\\', '/') + Path.DirectorySeparatorChar;
             string fullPath = Path.GetFullPath(fileName);
             return fullPath.StartsWith(baseDir, StringComparison.OrdinalIgnoreCase);
         }

@@ -30,10 +30,6 @@ namespace EvlaVia
             {
                 if (!IsPostBack)
                 {
-                    Common.CheckUserLogin();
-                }
-                if (!IsPostBack)
-                {
                     txtPwd.Focus();
 
                     id = Request.QueryString["TokenID"];

@@ -460,7 +460,7 @@ namespace EvlaVia
             }
             try
             {
-                string baseDir = System.IO.Path.GetFullPath(Server.MapPath(string.Format("{0}\\{1}", System.Web.HttpContext.Current.Request.ApplicationPath, @"Upload")));
+                string baseDir = System.IO.Path.GetFullPath(Server.MapPath("~/Upload"));
                 if (!baseDir.EndsWith(System.IO.Path.DirectorySeparatorChar.ToString()))
                 {
                     baseDir += System.IO.Path.DirectorySeparatorChar;
@@ -519,7 +519,7 @@ namespace EvlaVia
 
                 string tempfile = System.DateTime.Now.Millisecond.ToString() + System.IO.Path.GetFileName(e.UploadedFile.FileName);
 
-                strFileNamePath = Server.MapPath(string.Format("{0}\\{1}\\{2}", System.Web.HttpContext.Current.Request.ApplicationPath, @"Upload", tempfile));
+                strFileNamePath = Server.MapPath("~/Upload/" + tempfile);
 
                 e.UploadedFile.SaveAs(strFileNamePath);
                 UploadingUtils.RemoveFileWithDelay(tempfile, strFileNamePath, 60);
