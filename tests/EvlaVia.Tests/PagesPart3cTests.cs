@@ -129,7 +129,24 @@ namespace EvlaVia.Tests
                 signer.GetStringAsync(site.Url + "SignRequest/WebForm1.aspx?tokenid=SIGNTOKEN0000000000000000000004").Result);
         }
         [Fact]
-        public void AUserAsksForFilesAndAStrangerOpensTheUploadPageWithoutLoggingIn()
+        public void AStrangerTypesAPublicLinksPasswordAndDownloadsTheFile()
+        {
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000905', 'deed.txt', 'Deed', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x64656564, 'N')");
+            LoginToExplorer();
+            string token = Share("FL00000905", new Dictionary<string, string> { { "chkPassword", "chkPassword" }, { "txtPwd", "Secret#2" }, { "txtConfPwd", "Secret#2" } });
+            var stranger = Client(new CookieContainer());
+            // the share page's password prompt asks no login: it holds the link's password to compare the typed one with
+            Assert.Equal("Secret#2", Field(stranger.GetStringAsync(site.Url + "Password.aspx?TokenID=" + token).Result, "hndPwd"));
+            string page = "ShareLink.aspx?TokenID=" + token;
+            string shared = Post(stranger, page, stranger.GetStringAsync(site.Url + page).Result, new Dictionary<string, string> { { "__EVENTARGUMENT", "ShowGrid" } });
+            Assert.Matches("<td[^>]*>deed.txt</td>", WebUtility.HtmlDecode(shared));
+            string selected = Post(stranger, page, shared, new Dictionary<string, string> { { "__EVENTTARGET", "GrdMain" }, { "__EVENTARGUMENT", "SELECT|0" } });
+            string path = Regex.Match(Post(stranger, page, selected, new Dictionary<string, string> { { "__EVENTARGUMENT", "DownloadSingleFile" } }), "DownloadZip\\('([^']*)'\\)").Groups[1].Value;
+            Assert.Equal("deed", stranger.GetStringAsync(site.Url + "DownloadFile.aspx?FLID=-1&EVENT=" + WebUtility.UrlEncode(path)).Result);
+        }
+
+        [Fact]
+        public void AUserAsksForFilesAndAStrangerUploadsOneIntoTheLinksFolder()
         {
             Sql("UPDATE USERMASTER SET FULLNAME = 'Ada Admin' WHERE USERID = 'UR0001'");
             LoginToExplorer();
@@ -143,6 +160,15 @@ namespace EvlaVia.Tests
             string upload = stranger.GetStringAsync(site.Url + "requestlink.aspx?tokenid=" + token).Result;
             Assert.Contains(">Contracts</span>", upload);                       // the link's title
             Assert.Matches("<span id=\"lblExpire1\"[^>]*display:none", upload);   // not expired
+            // a file chosen goes up with the page (Upload_FileUploadComplete), is listed ("AttachFiles##") and filed (cbMain)
+            var post = new MultipartFormDataContent();
+            post.Add(new StringContent(Field(upload, "__VIEWSTATE")), "__VIEWSTATE");
+            post.Add(new ByteArrayContent(System.Text.Encoding.UTF8.GetBytes("minutes")), "Upload", "minutes.txt");
+            string link = "requestlink.aspx?tokenid=" + token, uploaded = stranger.PostAsync(site.Url + link, post).Result.Content.ReadAsStringAsync().Result;
+            string file = Regex.Unescape(Regex.Match(uploaded, "\"callbackData\":\"([^\"]*)\"").Groups[1].Value);
+            string listed = Post(stranger, link, uploaded, new Dictionary<string, string> { { "__EVENTARGUMENT", "AttachFiles##" + file } });
+            Assert.Contains("window['cbMain_result'] = \"SUCCESS\"", Post(stranger, link, listed, new Dictionary<string, string> { { "__EVENTTARGET", "cbMain" }, { "__EVENTARGUMENT", "STARTUPLOAD##" } }));
+            Assert.Equal("minutes", System.Text.Encoding.UTF8.GetString((byte[])Sql("SELECT DOCUMENT FROM CONTAINER WHERE FILENAME = 'minutes.txt' AND FOLDERID = 'FD00000001'")));
             // an unknown token: the page says the link does not exist
             string unknown = stranger.GetStringAsync(site.Url + "requestlink.aspx?tokenid=NOSUCHTOKEN").Result;
             Assert.DoesNotMatch("<span id=\"lblExpire1\"[^>]*display:none", unknown);
