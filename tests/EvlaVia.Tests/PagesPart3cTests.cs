@@ -18,7 +18,7 @@ namespace EvlaVia.Tests
         {
             string page = "SharedLinkConfig.aspx?MODE=N&FFID=" + fileId + "&NAMEPATH=Contracts";
             string form = http.GetStringAsync(site.Url + page).Result;
-            string token = Regex.Match(form, "ShareLink.aspx\\?TokenID=([A-Za-z0-9]+)").Groups[1].Value;
+            string token = Regex.Match(form, "SharedLink.aspx\\?TokenID=([A-Za-z0-9]+)").Groups[1].Value;
             Assert.NotEqual("", token);
             options["__EVENTARGUMENT"] = "SHARE";
             Assert.Contains("window.parent.closePublicLink(false);", Post(http, page, form, options));
@@ -31,7 +31,7 @@ namespace EvlaVia.Tests
             LoginToExplorer();
             string token = Share("FL00000001", new Dictionary<string, string>());
             var stranger = Client(new CookieContainer());
-            string shared = WebUtility.HtmlDecode(stranger.GetStringAsync(site.Url + "ShareLink.aspx?TokenID=" + token).Result);
+            string shared = WebUtility.HtmlDecode(stranger.GetStringAsync(site.Url + "SharedLink.aspx?TokenID=" + token).Result);
             Assert.Matches("<td[^>]*>offer.txt</td>", shared);
             Assert.DoesNotContain("promptPassword();", shared);
         }
@@ -43,12 +43,12 @@ namespace EvlaVia.Tests
             LoginToExplorer();
             string token = Share("FL00000904", new Dictionary<string, string> { { "chkPassword", "chkPassword" }, { "txtPwd", "Secret#1" }, { "txtConfPwd", "Secret#1" } });
             var stranger = Client(new CookieContainer());
-            string shared = stranger.GetStringAsync(site.Url + "ShareLink.aspx?TokenID=" + token).Result;
+            string shared = stranger.GetStringAsync(site.Url + "SharedLink.aspx?TokenID=" + token).Result;
             Assert.Contains("promptPassword();", shared);   // the password prompt comes first
             Assert.DoesNotContain("terms.txt", shared);
             // a link whose expiry date has passed: the page says so and lists nothing
             Sql("INSERT INTO SHARELINK (TOKENID, FFID, USERID, SETPWD, EXPIREDT) VALUES ('expiredtoken01', 'FL00000904', 'UR0001', 0, DATEADD(DAY, -2, GETDATE()))");
-            string expired = stranger.GetStringAsync(site.Url + "ShareLink.aspx?TokenID=expiredtoken01").Result;
+            string expired = stranger.GetStringAsync(site.Url + "SharedLink.aspx?TokenID=expiredtoken01").Result;
             Assert.Contains("This link has expired.", expired);
             Assert.DoesNotContain("terms.txt", expired);
         }
@@ -137,7 +137,7 @@ namespace EvlaVia.Tests
             var stranger = Client(new CookieContainer());
             // the share page's password prompt asks no login: it holds the link's password to compare the typed one with
             Assert.Equal("Secret#2", Field(stranger.GetStringAsync(site.Url + "Password.aspx?TokenID=" + token).Result, "hndPwd"));
-            string page = "ShareLink.aspx?TokenID=" + token;
+            string page = "SharedLink.aspx?TokenID=" + token;
             string shared = Post(stranger, page, stranger.GetStringAsync(site.Url + page).Result, new Dictionary<string, string> { { "__EVENTARGUMENT", "ShowGrid" } });
             Assert.Matches("<td[^>]*>deed.txt</td>", WebUtility.HtmlDecode(shared));
             string selected = Post(stranger, page, shared, new Dictionary<string, string> { { "__EVENTTARGET", "GrdMain" }, { "__EVENTARGUMENT", "SELECT|0" } });

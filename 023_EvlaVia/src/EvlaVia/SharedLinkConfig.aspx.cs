@@ -75,7 +75,7 @@ namespace EvlaVia
                         dtShare = objDB.cmdDataTable("SELECT * FROM SHARELINK WHERE TOKENID='" + ViewState["TOKENID"].ToString().Replace("'", "''") + "'");
                         if (dtShare.Rows.Count > 0)
                         {
-                            dynamic.Text = appPath + "ShareLink.aspx?TokenID=" + dtShare.Rows[0]["TOKENID"].ToString();
+                            dynamic.Text = appPath + "SharedLink.aspx?TokenID=" + dtShare.Rows[0]["TOKENID"].ToString();
                             ViewState["TOKENID"] = dtShare.Rows[0]["TOKENID"].ToString();
 
                             if ((bool)dtShare.Rows[0]["SETPWD"])
@@ -109,7 +109,7 @@ namespace EvlaVia
                         {
                             ViewState["TOKENID"] = GetTokenID();
                         }
-                        dynamic.Text = appPath + "ShareLink.aspx?TokenID=" + ViewState["TOKENID"];
+                        dynamic.Text = appPath + "SharedLink.aspx?TokenID=" + ViewState["TOKENID"];
 
                         EnableDisable();
                     }

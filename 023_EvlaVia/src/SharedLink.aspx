@@ -4,7 +4,7 @@
 <%@ Register Src="~/Controls/RTFViewer.ascx" TagName="RTFViewer" TagPrefix="uc" %>
 <%@ Register Src="~/Controls/GDViewer.ascx" TagName="GDViewer" TagPrefix="uc" %>
 <%@ Register Src="~/Controls/dvEmailReader.ascx" TagName="dvEmailReader" TagPrefix="uc" %>
-<%-- A public share (ShareLink.aspx?TokenID=<SHARELINK token>, no login): the shared file or folder in a grid. An
+<%-- A public share (SharedLink.aspx?TokenID=<SHARELINK token>, no login; the page the links name): the shared file or folder in a grid. An
      expired link shows lblExpire; a link with a password asks for it (promptPassword: Password.aspx in WinPromptPwd)
      before the post-back "ShowGrid" lists it. "ExpandGrid##<folder>", "Up##<folder>##<mode>", "DownloadSingleFile"
      (the selected rows) and "DownloadZipFile" are the page's other post-backs. --%>
