@@ -28,6 +28,7 @@
       input.value = ''; ((u && u.props.uploaded) || []).forEach(function (e) { OnFileUploadComplete(null, e); });
     });
   }
+  document.addEventListener('click', function (x) { if (x.target.closest('#GrdAttachments tr[data-key]')) x.stopPropagation(); }, true);   // a row is not selected on the server
   document.addEventListener('submit', function (x) { if (x.submitter && x.submitter.closest('#GrdAttachments')) { x.preventDefault(); PartialPost('', null, x.submitter); } }, true);
   function OnFileUploadComplete(s, e) { if (!e.isValid) alert(e.errorText); else if (e.callbackData) PartialPost('AttachFiles##' + e.callbackData); }
   function StartUpload() { cbMain.PerformCallback('STARTUPLOAD##'); }
