@@ -9,6 +9,11 @@
 <script type="text/javascript">
   function HideProcessWindow() { }
   window.Win_Close = function () { if (window.opener) window.close(); else if (window.parent && window.parent.HideGeneralWindow) window.parent.HideGeneralWindow(); };
+  // Add: the documents chosen in DocumentBrowser (it posts "AddDocs::<ids>::<names>::<icons>" here) come in as "NewAttachment<id>♠<name>"
+  window.addEventListener('load', function () {
+    var post = window.__doPostBack;
+    window.__doPostBack = function (t, a) { var p = (a || '').split('::'); if (p[0] == 'AddDocs' && p[1]) a = 'NewAttachment' + p[1].split(',')[0] + '\u2660' + p[2].split(',')[0]; post(t, a); };
+  });
 </script></head>
 <body>
 <form id="form1" runat="server">
@@ -24,9 +29,10 @@
   <dx:ASPxLabel ID="lblAttach" runat="server" Text="Attachments" />
   <asp:UpdatePanel ID="UPAttachment" runat="server"><ContentTemplate>
     <dx:ASPxTokenBox ID="ASPxtknattach" runat="server" />
-    <dx:ASPxButton ID="ASPxButtonAdd" runat="server" Text="Add" AutoPostBack="false" />
+    <dx:ASPxButton ID="ASPxButtonAdd" runat="server" Text="Add" AutoPostBack="false" ClientSideEvents-Click="function(){window.open('DocumentBrowser.aspx?openmode=2', 'ETAttach', 'width=700,height=500');}" />
   </ContentTemplate></asp:UpdatePanel>
   <dx:ASPxLabel ID="lblsubj" runat="server" Text="Subject" /> <dx:ASPxTextBox ID="txtSub" runat="server" />
+  <dx:ASPxLabel ID="lblMessage" runat="server" Text="Message" /><br />
   <dxhe:ASPxHtmlEditor ID="HTMLMessage" runat="server" />
   <dx:ASPxButton ID="btnsend" runat="server" Text="Send" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ __doPostBack('', 'SENDEMAIL'); }" /></dx:ASPxButton>
   <dx:ASPxButton ID="btncancel" runat="server" Text="Cancel" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ window.Win_Close(); }" /></dx:ASPxButton>

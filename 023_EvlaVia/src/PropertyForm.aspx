@@ -42,7 +42,7 @@
     <dx:ASPxLabel ID="lblAccessed" runat="server" Text="Accessed" />
     <dx:ASPxLabel ID="lblAccessedFileFolder" runat="server" Text=":" />
     <dx:ASPxLabel ID="txtAccessed" runat="server" />
-    <dx:ASPxRoundPanel ID="ASPxRoundPanel2" runat="server" HeaderText="Document ID"><dx:ASPxTextBox ID="txtToken" runat="server" /> <dx:ASPxButton ID="btnEdit" runat="server" Text="Edit" AutoPostBack="false" /> <dx:ASPxButton ID="btnDelete" runat="server" Text="Delete" AutoPostBack="false" /></dx:ASPxRoundPanel>
+    <dx:ASPxRoundPanel ID="ASPxRoundPanel2" runat="server" HeaderText="Document ID"><dx:ASPxTextBox ID="txtToken" runat="server" /> <dx:ASPxButton ID="btnEdit" runat="server" Text="Edit" AutoPostBack="false" ClientSideEvents-Click="function(){window.open('dvDocIDEdit.aspx?ffID=' + encodeURIComponent(new URLSearchParams(location.search).get('FID')) + '&amp;tokens=' + encodeURIComponent(document.getElementById('txtToken').value), 'DocIdEdit');}" /> <dx:ASPxButton ID="btnDelete" runat="server" Text="Delete" AutoPostBack="false" ClientSideEvents-Click="function(){popUpDeleteToken.Show();}" /></dx:ASPxRoundPanel>
     <dx:ASPxRoundPanel ID="ASPxRoundPanel1" runat="server" />
     <dx:ASPxLabel ID="lblIcon0" runat="server" Text="Folder icon" />
     <dx:ASPxLabel ID="ASPxLabel2" runat="server" />
@@ -235,7 +235,7 @@
   <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl3" runat="server" /></dx:ASPxPopupControl>
   <dx:ASPxPopupControl ID="WinMessage" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl9" runat="server" /></dx:ASPxPopupControl>
   <asp:UpdatePanel ID="updatedeleteconfirm" runat="server" UpdateMode="Conditional" OnUnload="UP_Unload"><ContentTemplate>
-  <dx:ASPxPopupControl ID="popUpDeleteToken" runat="server"><dx:ASPxLabel ID="lblEditDeleteMsg" runat="server" Text="Edit Delete Msg" /> <dx:ASPxCheckBox ID="chkEditDelete" runat="server" Text="Edit Delete" /> <dx:ASPxButton ID="btnYes" runat="server" Text="Yes" AutoPostBack="false" /> <dx:ASPxButton ID="btnNo" runat="server" Text="No" AutoPostBack="false" /></dx:ASPxPopupControl>
+  <dx:ASPxPopupControl ID="popUpDeleteToken" runat="server"><dx:ASPxLabel ID="lblEditDeleteMsg" runat="server" Text="Remove the document ID pattern?" /> <dx:ASPxCheckBox ID="chkEditDelete" runat="server" Text="Also from the documents already in the cabinet" /> <dx:ASPxButton ID="btnYes" runat="server" Text="Yes" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('','confirmdelete##');}" /> <dx:ASPxButton ID="btnNo" runat="server" Text="No" AutoPostBack="false" ClientSideEvents-Click="function(){popUpDeleteToken.Hide();}" /></dx:ASPxPopupControl>
   </ContentTemplate></asp:UpdatePanel>
 </form>
 </body>

@@ -19,6 +19,12 @@
   function ugUser(mode, type, grid) { var id = mode == 2 ? ugKey(grid, 'USERID') : ''; if (mode == 2 && !id) { alert('Select a user.'); return; } ugOpen('NewUser.aspx?ACTIONTYPE=' + mode + '&UserType=' + type + '&USERID=' + id, 'User'); }
   function ugGroup(mode) { var id = mode == 2 ? ugKey('gvGroups', 'GROUPID') : ''; if (mode == 2 && !id) { alert('Select a group.'); return; } ugOpen('NewGroup.aspx?ACTIONTYPE=' + mode + '&GROUPID=' + id, 'Group'); }
   function RefreshGrid_Group() { __doPostBack('', 'FILLGROUPS'); }
+  // external users: New asks the licence ("EXTVALIDATION"), whose answer AllowExtCreate opens ExternalUsersList.aspx
+  // (ACTIONTYPE 1 new, 2 edit; USERID); Delete posts DELETE##<row>,4
+  function ugExtRow() { var rows = Array.prototype.slice.call(document.querySelectorAll('#gvExtUser tr[data-key]')), r = document.querySelector('#gvExtUser tr.dxgvFocusedRow[data-key]'); return r ? { id: r.getAttribute('data-key'), index: rows.indexOf(r) } : null; }
+  function AllowExtCreate() { ugOpen('ExternalUsersList.aspx?ACTIONTYPE=1&USERID=', 'External user'); }
+  function ugExtEdit() { var u = ugExtRow(); if (!u) { alert('Select a user.'); return; } ugOpen('ExternalUsersList.aspx?ACTIONTYPE=2&USERID=' + encodeURIComponent(u.id), 'External user'); }
+  function ugExtDelete() { var u = ugExtRow(); if (u && confirm('Delete this external user?')) Post('DELETE##' + u.index + ',4,'); }
 </script></head>
 <body>
 <form id="form1" runat="server">
@@ -30,7 +36,7 @@
   <dx:ASPxGridViewExporter ID="exporter" runat="server" />
   <asp:UpdatePanel ID="UpdateTab" runat="server" UpdateMode="Conditional" OnUnload="UpdateTab_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxPanel ID="pnlMenu" runat="server" />
-  <p><a href="#" onclick="__doPostBack('', 'TabAllUsers'); return false;">Users</a> | <a href="#" onclick="__doPostBack('', 'FILLGROUPS'); return false;">Groups</a></p>
+  <p><a href="#" onclick="__doPostBack('', 'TabAllUsers'); return false;">Users</a> | <a href="#" onclick="__doPostBack('', 'FILLGROUPS'); return false;">Groups</a> | <a href="#" onclick="__doPostBack('', 'FILLEXTUSERS'); return false;">External users</a></p>
   <dx:ASPxListBox ID="lstUG" runat="server" />
   <dx:ASPxPanel ID="pnlTitle" runat="server" />
   <dx:ASPxImage ID="imgTitle" runat="server" />
@@ -56,12 +62,12 @@
   <dx:ASPxButton ID="btnGrpEdit" runat="server" AutoPostBack="false" ClientSideEvents-Click="function(){ugGroup(2);}" Text="GrpEdit" />
   <dx:ASPxButton ID="btnGrpDelete" runat="server" AutoPostBack="false" Text="GrpDelete" />
   <asp:UpdatePanel ID="UPExtUsers" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-  <dx:ASPxGridView ID="gvExtUser" runat="server" OnDataBinding="gvExtUser_DataBinding" />
-  <dx:ASPxLabel ID="lblExtUserCnt" runat="server" />
+  <dx:ASPxGridView ID="gvExtUser" runat="server" KeyFieldName="USERID" OnDataBinding="gvExtUser_DataBinding" />
+  <dx:ASPxLabel ID="lblExtUserCnt" runat="server" Text="External users:" />
   <dx:ASPxLabel ID="lblExtUserCntAns" runat="server" />
-  <dx:ASPxButton ID="btnExtNew" runat="server" AutoPostBack="false" Text="New" />
-  <dx:ASPxButton ID="btnExtEdit" runat="server" AutoPostBack="false" Text="Edit" />
-  <dx:ASPxButton ID="btnExtDelete" runat="server" AutoPostBack="false" Text="Delete" />
+  <dx:ASPxButton ID="btnExtNew" runat="server" AutoPostBack="false" Text="New" ClientSideEvents-Click="function(){Post('EXTVALIDATION');}" />
+  <dx:ASPxButton ID="btnExtEdit" runat="server" AutoPostBack="false" Text="Edit" ClientSideEvents-Click="function(){ugExtEdit();}" />
+  <dx:ASPxButton ID="btnExtDelete" runat="server" AutoPostBack="false" Text="Delete" ClientSideEvents-Click="function(){ugExtDelete();}" />
   <asp:UpdatePanel ID="UPConUsers" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxPageControl ID="pageConUsers" runat="server" />
   <dx:ASPxGridView ID="gvConUsers" runat="server" OnDataBinding="gvConUsers_DataBinding" />

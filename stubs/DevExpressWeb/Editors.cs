@@ -436,9 +436,10 @@ namespace DevExpress.Web
     public class ASPxTokenBox : ASPxListEdit
     {
         public TokenCollection Tokens { get; } = new TokenCollection();
-        public override object Value { get { return string.Join(",", Tokens); } set { Tokens.Clear(); if (value != null) Tokens.AddRange(Convert.ToString(value).Split(new[] { ',' }, StringSplitOptions.RemoveEmptyEntries)); } }
+        // the value of a token is the value of the item it names (its text), else the token itself
+        public override object Value { get { return string.Join(",", Tokens.Select(t => { var i = Items.FindByText(t); return i == null ? t : Convert.ToString(i.Value); })); } set { Tokens.Clear(); if (value != null) Tokens.AddRange(Convert.ToString(value).Split(new[] { ',' }, StringSplitOptions.RemoveEmptyEntries)); } }
         protected override HtmlTextWriterTag TagKey { get { return HtmlTextWriterTag.Input; } }
-        protected override void AddAttributesToRender(HtmlTextWriter writer) { writer.AddAttribute(HtmlTextWriterAttribute.Value, Convert.ToString(Value)); base.AddAttributesToRender(writer); }
+        protected override void AddAttributesToRender(HtmlTextWriter writer) { writer.AddAttribute(HtmlTextWriterAttribute.Value, string.Join(",", Tokens)); base.AddAttributesToRender(writer); }
         protected override void RenderContents(HtmlTextWriter writer) { }
         protected override void SetPostedText(string text) { Value = text; }
     }

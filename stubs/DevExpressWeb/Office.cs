@@ -134,9 +134,22 @@ namespace DevExpress.Web.ASPxHtmlEditor
     public class HtmlEditorImageUploadSettings { public string UploadImageFolder { get; set; } public string UploadFolder { get; set; } }
     public class HtmlEditorInsertImageDialogSettings { public HtmlEditorImageUploadSettings SettingsImageUpload { get; } = new HtmlEditorImageUploadSettings(); }
     public class HtmlEditorDialogSettings { public HtmlEditorInsertImageDialogSettings InsertImageDialog { get; } = new HtmlEditorInsertImageDialogSettings(); }
-    public class ASPxHtmlEditor : ASPxWebControl
+    /// <summary>An HTML editor in its plainest form: its HTML in a text area, the text posted back kept as its Html.</summary>
+    public class ASPxHtmlEditor : ASPxWebControl, System.Web.UI.IPostBackDataHandler
     {
         public string Html { get; set; }
+        protected override void OnPreRender(EventArgs e) { base.OnPreRender(e); if (Page != null) Page.RegisterRequiresPostBack(this); }
+        public bool LoadPostData(string postDataKey, System.Collections.Specialized.NameValueCollection postCollection) { if (postCollection[UniqueID] != null) Html = postCollection[UniqueID]; return false; }
+        public void RaisePostDataChangedEvent() { }
+        protected override void RenderContents(System.Web.UI.HtmlTextWriter writer)
+        {
+            writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Name, UniqueID);
+            writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Rows, "10");
+            writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Cols, "80");
+            writer.RenderBeginTag(System.Web.UI.HtmlTextWriterTag.Textarea);
+            writer.WriteEncodedText(Html ?? "");
+            writer.RenderEndTag();
+        }
         public HtmlEditorDialogSettings SettingsDialogs { get; } = new HtmlEditorDialogSettings();
         public List<MenuItem> ContextMenuItems { get; } = new List<MenuItem>();
         public HtmlEditorImageUploadSettings SettingsImageUpload { get; } = new HtmlEditorImageUploadSettings();

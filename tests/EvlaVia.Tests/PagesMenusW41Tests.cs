@@ -111,11 +111,14 @@ namespace EvlaVia.Tests
         public void ADocumentIdPatternIsSetFromItsParts()
         {
             LoginToExplorer();
+            // the cabinet's properties: Document ID's Edit opens dvDocIDEdit with the cabinet and its pattern
+            Assert.Contains("dvDocIDEdit.aspx?ffID=", Get("PropertyForm.aspx?FID=FD00000001"));
             const string page = "dvDocIDEdit.aspx?ffID=FD00000001&tokens=";
             string form = Get(page);
             Assert.Contains("Global counter", form);
             Post(page, form, "__EVENTARGUMENT", "confirmupdate##<<Cabinet Name>>\u2660<<Counter:7>>");
             Assert.Equal("<<CABNAME>><<COUNTER>>", Sql("SELECT DOCID FROM DOCIDSETTINGS WHERE CABINETID = 'FD00000001'"));
+            Assert.Contains("value=\"&lt;&lt;Cabinet Name>>&lt;&lt;Counter: 7", Get("PropertyForm.aspx?FID=FD00000001"));
         }
     
 

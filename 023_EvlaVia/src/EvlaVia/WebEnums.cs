@@ -14,11 +14,11 @@ namespace EvlaVia
     /// <summary>Directions of parameters whose value the procedure hands back: only back, or in and back.</summary>
     public enum ReturnType { RETURNVALUE = 2, BOTH = 3 }
 
-    /// <summary>Modes of the external users' list (add or modify a user).</summary>
+    /// <summary>Modes of the external users' list (add or modify a user): UPDATE_EXTUSER's INTID, as 039's external user control passes it.</summary>
     public static class clsUtility
     {
-        public const int USR_ADD_MODE = 0;
-        public const int USR_MOD_MODE = 1;
+        public const int USR_ADD_MODE = 1;
+        public const int USR_MOD_MODE = 2;
     }
 
     /// <summary>Answers of the file server to a domain sign-in (clsSocket.DOMAINUSER_AUTHENTICATION; 3 also when it cannot be asked).</summary>
