@@ -23,7 +23,7 @@
   </table>
   <asp:UpdatePanel ID="UPTokens" runat="server"><ContentTemplate>
     <dx:ASPxLabel ID="lblto" runat="server" Text="To" /> <dx:ASPxTokenBox ID="ASPxTknTo" runat="server" />
-    <dx:ASPxButton ID="btnAdrsBook" runat="server" Text="Address book" AutoPostBack="false" />
+    <dx:ASPxButton ID="btnAdrsBook" runat="server" Text="Address book" AutoPostBack="false" ClientSideEvents-Click="function(){window.open('frmaddressbook.aspx', 'AddressBook', 'width=700,height=500');}" />
     <dx:ASPxLabel ID="lblBcc" runat="server" Text="Bcc" /> <dx:ASPxTokenBox ID="ASPxTknBCC" runat="server" />
   </ContentTemplate></asp:UpdatePanel>
   <dx:ASPxLabel ID="lblAttach" runat="server" Text="Attachments" />
