@@ -7,7 +7,8 @@
 <%-- A public share (SharedLink.aspx?TokenID=<SHARELINK token>, no login; the page the links name): the shared file or folder in a grid. An
      expired link shows lblExpire; a link with a password asks for it (promptPassword: Password.aspx in WinPromptPwd)
      before the post-back "ShowGrid" lists it. "ExpandGrid##<folder>", "Up##<folder>##<mode>", "DownloadSingleFile"
-     (the selected rows) and "DownloadZipFile" are the page's other post-backs. --%>
+     (the selected rows) and "DownloadZipFile" are the page's other post-backs. A share link's token (SHARE_LINKS) opens
+     sharedlogin.aspx first; once it accepted the visitor, the link's documents are listed and their downloads recorded. --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>Shared link</title><link rel="stylesheet" href="css/site.css" />

@@ -146,6 +146,30 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void AStrangerOpensAShareLinkWithItsPasswordAndTheDownloadIsRecorded()
+        {
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000906', 'memo.txt', 'Memo', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x6d656d6f, 'N')");
+            LoginToExplorer();
+            const string create = "CreateSharedLink.aspx?MODE=N&FFID=FL00000906";
+            string form = http.GetStringAsync(site.Url + create).Result;
+            string token = Regex.Match(form, "name=\"hdnTokenID\" value=\"([0-9A-F]{32})\"").Groups[1].Value;
+            Post(http, create, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SHARE##" }, { "txtSubject", "Memo" }, { "tknEmail", "someone@example.org" }, { "chkPassword", "chkPassword" }, { "txtPassword", "Secret#3" } });
+            var stranger = Client(new CookieContainer());
+            // the link's page sends a stranger to the link's entry page, which takes the password
+            Assert.EndsWith("sharedlogin.aspx?tokenid=" + token, stranger.GetAsync(site.Url + "sharedlink.aspx?tokenid=" + token).Result.Headers.Location.OriginalString);
+            stranger.GetStringAsync(site.Url + "sharedlogin.aspx?tokenid=" + token).Wait();
+            string check(string pwd) => stranger.PostAsync(site.Url + "sharedlogin.aspx/IsRequiredPwd", new StringContent("{\"pwd\":\"" + pwd + "\",\"remember\":false,\"tokenid\":\"" + token + "\"}", System.Text.Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Result;
+            Assert.DoesNotContain("\"T\"", check("wrong"));
+            Assert.Contains("\"T\"", check("Secret#3"));
+            string page = "sharedlink.aspx?tokenid=" + token, shared = stranger.GetStringAsync(site.Url + page).Result;
+            Assert.Matches("<td[^>]*>memo.txt</td>", WebUtility.HtmlDecode(shared));
+            string selected = Post(stranger, page, shared, new Dictionary<string, string> { { "__EVENTTARGET", "GrdMain" }, { "__EVENTARGUMENT", "SELECT|0" } });
+            string path = Regex.Match(Post(stranger, page, selected, new Dictionary<string, string> { { "__EVENTARGUMENT", "DownloadSingleFile" } }), "DownloadZip\\('([^']*)'\\)").Groups[1].Value;
+            Assert.Equal("memo", stranger.GetStringAsync(site.Url + "DownloadFile.aspx?FLID=-1&EVENT=" + WebUtility.UrlEncode(path)).Result);
+            Assert.Equal(1, System.Convert.ToInt32(Sql("SELECT COUNT(*) FROM SHARE_HISTORY WHERE TOKENID = '" + token + "' AND FILEID = 'FL00000906' AND TTYPE = 1")));
+        }
+
+        [Fact]
         public void AUserAsksForFilesAndAStrangerUploadsOneIntoTheLinksFolder()
         {
             Sql("UPDATE USERMASTER SET FULLNAME = 'Ada Admin' WHERE USERID = 'UR0001'");

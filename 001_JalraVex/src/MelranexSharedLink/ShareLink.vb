@@ -108,7 +108,7 @@ Namespace MelranexSharedLink
                 ' If no row matches the token, every property keeps its current value. For a new
                 ' instance, TOKENID stays Nothing.
                 If tblSharedDetails.Rows.Count > 0 Then
-                    TOKENID = tblSharedDetails.Rows(0)("TOKENID").ToString()
+                    Me.TOKENID = tblSharedDetails.Rows(0)("TOKENID").ToString()   ' Me: the parameter TokenID bears the same name
                     USERID = tblSharedDetails.Rows(0)("USERID").ToString()
                     ' These casts from the row throw if the column is DBNull. The Catch logs it,
                     ' and every property after the failing column keeps its earlier value.

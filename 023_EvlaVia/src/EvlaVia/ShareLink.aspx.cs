@@ -91,6 +91,10 @@ namespace EvlaVia
                 if (!IsPostBack)
                 {
                     this.ViewState["tokenId"] = Request.QueryString["TokenID"];
+                    if (ShowSharedDocuments())
+                    {
+                        return;
+                    }
                     objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                     objDB.OpenConnection();
 
@@ -125,13 +129,13 @@ namespace EvlaVia
                 {
                     if ((Request[postEventArgumentID]).ToString().Contains("DownloadZipFile"))
                     {
-                        ZipAllFiles();
+                        if (SharedDownload()) ZipAllFiles();
                         UPMain.Update();
                         HideLoadingPanel();
                     }
                     else if ((Request[postEventArgumentID]).ToString().Contains("DownloadSingleFile"))
                     {
-                        DownloadSingleFile();
+                        if (SharedDownload()) DownloadSingleFile();
                         UPMain.Update();
                         HideLoadingPanel();
                     }
@@ -193,6 +197,87 @@ namespace EvlaVia
                 Common.Error_Display(ex1);
             }
 
+        }
+
+        /// <summary>The share link (SHARE_LINKS) sharedlogin accepted for this session: null for a public link (SHARELINK).</summary>
+        private JalraVex.MelranexSharedLink.ShareLink AcceptedShareLink()
+        {
+            string token = Convert.ToString(this.ViewState["tokenId"]);
+            return (Session["@@" + token] as string) == "Y" ? Session[token] as JalraVex.MelranexSharedLink.ShareLink : null;
+        }
+
+        /// <summary>A share link's token: its documents once sharedlogin accepted the visitor, else its entry page
+        /// (or, past its expiry, the expired label). False for a public link's token.</summary>
+        private bool ShowSharedDocuments()
+        {
+            JalraVex.MelranexSharedLink.ShareLink sh = AcceptedShareLink();
+            if (sh == null)
+            {
+                string token = Convert.ToString(this.ViewState["tokenId"]);
+                sh = new JalraVex.MelranexSharedLink.ShareLink(token);
+                if (sh.TOKENID == null)
+                {
+                    return false;
+                }
+                if (sh.EXPIRY && DateTime.Compare(sh.EXPIRYDATE.Value.Date, DateTime.Now.Date) < 0)
+                {
+                    lblExpire.ClientVisible = true;
+                }
+                else
+                {
+                    Response.Redirect("sharedlogin.aspx?tokenid=" + HttpUtility.UrlEncode(token), false);
+                }
+                return true;
+            }
+            dtTable = GridTable();
+            foreach (DataRow row in sh.GetSharedDocuments().Rows)
+            {
+                dr = dtTable.NewRow();
+                dr["ID"] = row["FILEID"];
+                dr["NAME"] = row["FILENAME"];
+                dr["DISPLAY SIZE"] = Math.Max(1, Convert.ToInt32(Convert.ToDouble(row["FILESIZE"]) / 1024)).ToString() + " KB";
+                Ext = Path.GetExtension(row["FILENAME"].ToString()).TrimStart('.').ToUpper();
+                dr["ICON"] = File.Exists(Server.MapPath("images\\Folder\\" + Ext + ".png")) ? "images\\Folder\\" + Ext + ".png" : "images\\Folder\\Others.png";
+                dtTable.Rows.Add(dr);
+            }
+            GrdMain.DataSource = dtTable;
+            GrdMain.DataBind();
+            GrdMain.FocusedRowIndex = -1;
+            this.ViewState["dtSharedTable"] = dtTable;
+            btnDownload.ClientVisible = !sh.DISABLEDOWNLOAD;
+            return true;
+        }
+
+        /// <summary>A share link's download: refused where the link disables downloads, else each selected file is
+        /// recorded in the link's history (with the recipient sharedlogin remembered). True for a public link.</summary>
+        private bool SharedDownload()
+        {
+            JalraVex.MelranexSharedLink.ShareLink sh = AcceptedShareLink();
+            if (sh == null)
+            {
+                return true;
+            }
+            if (sh.DISABLEDOWNLOAD)
+            {
+                return false;
+            }
+            HttpCookie recipient = Request.Cookies["PUBLICSHARE"];
+            foreach (object id in GrdMain.GetSelectedFieldValues("ID"))
+            {
+                JalraVex.MelranexSharedLink.SharedHistory history = new JalraVex.MelranexSharedLink.SharedHistory();
+                history.TOKENID = sh.TOKENID;
+                history.FILEID = id.ToString();
+                history.IPADDRESS = Request.UserHostAddress;
+                history.TTYPE = JalraVex.MelranexSharedLink.SharedHistory.TranType.Download;
+                if (recipient != null)
+                {
+                    history.RECIPIENT = recipient["ENAME"];
+                    history.EMAIL = recipient["EMAIL"];
+                    history.COMPANY = recipient["COMP"];
+                }
+                history.AddShareLinkHistory(ref history);
+            }
+            return true;
         }
 
         private void HideLoadingPanel()
