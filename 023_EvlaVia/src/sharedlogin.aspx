@@ -9,7 +9,7 @@
   // Open: the page methods check what the link asks for (GetOptions), then the link's page lists its documents
   function token() { return new URLSearchParams(location.search).get('tokenid') || ''; }
   function OpenLink() {
-    var v = function (id) { return document.getElementById(id).value; }, remember = document.getElementById('chkRemember').checked;
+    var v = function (id) { return document.getElementById(id).value; }, remember = chkRemember.GetChecked();
     var open = function () { PageMethods.GenerateTokenWithPrefix(token(), function (r) { if (r == 'Y') location.href = 'sharedlink.aspx?tokenid=' + encodeURIComponent(token()); }); };
     PageMethods.GetOptions(token(), function (o) {
       var done = function (r) { if (r == 'T') open(); else alert(r); };

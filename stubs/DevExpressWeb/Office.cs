@@ -176,7 +176,43 @@ namespace DevExpress.Web.ASPxScheduler
 
 namespace DevExpress.XtraReports.Web
 {
-    public class ASPxDocumentViewer : DevExpress.Web.ASPxWebControl { public object Report { get; set; } }
+    public class ASPxDocumentViewer : DevExpress.Web.ASPxWebControl
+    {
+        public object Report { get; set; }
+        /// <summary>The report's text as a table: a row of each band's labels; a detail report's band once for each row of
+        /// its data source, its labels' "[FIELD]"s and Text bindings read from that row.</summary>
+        protected override void RenderContents(System.Web.UI.HtmlTextWriter writer)
+        {
+            var report = Report as DevExpress.XtraReports.UI.XtraReport;
+            if (report == null) return;
+            writer.RenderBeginTag(System.Web.UI.HtmlTextWriterTag.Table);
+            RenderBands(writer, report.Bands, null);
+            writer.RenderEndTag();
+        }
+        static void RenderBands(System.Web.UI.HtmlTextWriter writer, System.Collections.Generic.IEnumerable<DevExpress.XtraReports.UI.Band> bands, System.Data.DataRow row)
+        {
+            foreach (var band in bands)
+            {
+                var detail = band as DevExpress.XtraReports.UI.DetailReportBand;
+                if (detail != null)
+                {
+                    var table = detail.DataSource as System.Data.DataTable;
+                    if (table != null) foreach (System.Data.DataRow r in table.Rows) RenderBands(writer, detail.Bands, r);
+                    continue;
+                }
+                writer.RenderBeginTag(System.Web.UI.HtmlTextWriterTag.Tr);
+                foreach (var label in band.Controls) { writer.RenderBeginTag(System.Web.UI.HtmlTextWriterTag.Td); writer.WriteEncodedText(LabelText(label, row)); writer.RenderEndTag(); }
+                writer.RenderEndTag();
+            }
+        }
+        static string LabelText(DevExpress.XtraReports.UI.XRControl label, System.Data.DataRow row)
+        {
+            if (row == null) return label.Text ?? "";
+            var bound = label.DataBindings.Find(b => b.PropertyName == "Text" && row.Table.Columns.Contains(b.DataMember));
+            if (bound != null) return System.Convert.ToString(row[bound.DataMember]);
+            return System.Text.RegularExpressions.Regex.Replace(label.Text ?? "", @"\[(\w+)\]", m => row.Table.Columns.Contains(m.Groups[1].Value) ? System.Convert.ToString(row[m.Groups[1].Value]) : m.Value);
+        }
+    }
 }
 
 namespace DevExpress.XtraCharts.Web

@@ -148,7 +148,7 @@ namespace EvlaVia.Tests
         [Fact]
         public void AStrangerOpensAShareLinkWithItsPasswordAndTheDownloadIsRecorded()
         {
-            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000906', 'memo.txt', 'Memo', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x6d656d6f, 'N')");
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000906', 'notice.txt', 'Notice', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x6e6f7465, 'N')");
             LoginToExplorer();
             const string create = "CreateSharedLink.aspx?MODE=N&FFID=FL00000906";
             string form = http.GetStringAsync(site.Url + create).Result;
@@ -162,10 +162,10 @@ namespace EvlaVia.Tests
             Assert.DoesNotContain("\"T\"", check("wrong"));
             Assert.Contains("\"T\"", check("Secret#3"));
             string page = "sharedlink.aspx?tokenid=" + token, shared = stranger.GetStringAsync(site.Url + page).Result;
-            Assert.Matches("<td[^>]*>memo.txt</td>", WebUtility.HtmlDecode(shared));
+            Assert.Matches("<td[^>]*>notice.txt</td>", WebUtility.HtmlDecode(shared));
             string selected = Post(stranger, page, shared, new Dictionary<string, string> { { "__EVENTTARGET", "GrdMain" }, { "__EVENTARGUMENT", "SELECT|0" } });
             string path = Regex.Match(Post(stranger, page, selected, new Dictionary<string, string> { { "__EVENTARGUMENT", "DownloadSingleFile" } }), "DownloadZip\\('([^']*)'\\)").Groups[1].Value;
-            Assert.Equal("memo", stranger.GetStringAsync(site.Url + "DownloadFile.aspx?FLID=-1&EVENT=" + WebUtility.UrlEncode(path)).Result);
+            Assert.Equal("note", stranger.GetStringAsync(site.Url + "DownloadFile.aspx?FLID=-1&EVENT=" + WebUtility.UrlEncode(path)).Result);
             Assert.Equal(1, System.Convert.ToInt32(Sql("SELECT COUNT(*) FROM SHARE_HISTORY WHERE TOKENID = '" + token + "' AND FILEID = 'FL00000906' AND TTYPE = 1")));
         }
 
