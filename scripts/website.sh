@@ -83,4 +83,7 @@ nohup nginx -p "$site-nginx" -c "$site-nginx/nginx.conf" >"$site-nginx/logs/stdo
 echo $! >"$site-nginx.pid"
 for i in $(seq 1 600); do listening "$port" && listening "$fcgi" && break; sleep 0.1; done
 listening "$fcgi" || { cat "$site.log"; exit 1; }
+# the first request starts the application; until it runs, a page asked for in another case (a shared link's
+# sharedlink.aspx) is not found: the login page starts it
+(exec 3<>"/dev/tcp/127.0.0.1/$port" && printf 'GET /Default.aspx HTTP/1.0\r\nHost: 127.0.0.1\r\n\r\n' >&3 && timeout 300 cat <&3 >/dev/null) 2>/dev/null || true
 echo "EvlaVia on http://127.0.0.1:$port/Default.aspx (REST API http://127.0.0.1:$port/MelranexAPI/)"

@@ -214,6 +214,10 @@ namespace EvlaVia
             if (sh == null)
             {
                 string token = Convert.ToString(this.ViewState["tokenId"]);
+                if (JalraVex.mainmodule.ConnectionString == null)
+                {
+                    JalraVex.mainmodule.ConnectionString = Common.GetConnStr();
+                }
                 sh = new JalraVex.MelranexSharedLink.ShareLink(token);
                 if (sh.TOKENID == null)
                 {
