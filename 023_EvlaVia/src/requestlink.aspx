@@ -34,7 +34,7 @@
   function StartUpload() { cbMain.PerformCallback('STARTUPLOAD##'); }
   function OnUploaded(s, e) { if (e.result == 'SUCCESS') location.href = 'requestlink.aspx?tokenid=' + encodeURIComponent(token()) + '&RESULT=SUCCESS'; }
   function CheckAndUpload() {
-    var v = function (id) { return document.getElementById(id).value; }, remember = document.getElementById('chkRemember').checked;
+    var v = function (id) { return document.getElementById(id).value; }, remember = chkRemember.GetChecked();
     PageMethods.GetOptions(token(), function (o) {
       var done = function (r) { if (r == 'T') StartUpload(); else alert(r); };
       if (o == 'TT') PageMethods.CheckBothOptions(v('txtName'), v('txtEmail'), v('txtCompany'), v('txtPassword'), remember, token(), done);
