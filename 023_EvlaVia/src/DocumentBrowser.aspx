@@ -29,7 +29,9 @@
   if (window.Sys && Sys.WebForms) Sys.WebForms.PageRequestManager.getInstance().add_endRequest(JoinRows);
   function SelectDocs() {
     var target = window.opener || window.parent;
-    if (target && target !== window) target.__doPostBack('', 'AddDocs::' + document.getElementById('HdnFFIDs').value.split('#').join(',') + '::' + document.getElementById('TxtFileNames').value.split(';').join(',') + '::' + document.getElementById('HdnIconPaths').value.split('#').join(','));
+    // a page that takes the ids itself (RelationForm's AddDocs) gets them; the others read the AddDocs post-back
+    if (target && target !== window && typeof target.AddDocs == 'function') target.AddDocs(document.getElementById('HdnFFIDs').value.split('#').join(','));
+    else if (target && target !== window) target.__doPostBack('', 'AddDocs::' + document.getElementById('HdnFFIDs').value.split('#').join(',') + '::' + document.getElementById('TxtFileNames').value.split(';').join(',') + '::' + document.getElementById('HdnIconPaths').value.split('#').join(','));
     if (window.opener) window.close();
   }
 </script></head>

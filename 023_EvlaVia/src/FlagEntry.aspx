@@ -27,10 +27,10 @@
       </Items></dx:ASPxRadioButtonList>
       <dx:ASPxButton ID="btnConfigure" runat="server" Text="Configure" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ OpenSecurity(); }" /></dx:ASPxButton>
       <dx:ASPxLabel ID="ASPxLabel1" runat="server" Text="Owner" /> <dx:ASPxCheckBox ID="chkDocOwnerShip" runat="server" />
-      <dx:ASPxComboBox ID="cmbDocOwnership" runat="server" />
+      <dx:ASPxComboBox ID="cmbDocOwnership" runat="server" ValueField="USERID" TextField="USERNAME" />
     </dx:ASPxRoundPanel>
     <dx:ASPxButton ID="btnSave" runat="server" Text="Save" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ __doPostBack('', 'Save'); }" /></dx:ASPxButton>
-    <dx:ASPxButton ID="btnCencel" runat="server" Text="Cancel" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ _GeneralWindowNoRefresh.Hide(); }" /></dx:ASPxButton>
+    <dx:ASPxButton ID="btnCencel" runat="server" Text="Cancel" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ parent._GeneralWindowNoRefresh.Hide(); }" /></dx:ASPxButton>
   </ContentTemplate></asp:UpdatePanel>
   <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl2" runat="server" /></dx:ASPxPopupControl>
   <asp:HiddenField ID="hdnSecurityTemplateID" runat="server" />

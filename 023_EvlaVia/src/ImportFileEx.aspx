@@ -13,6 +13,7 @@
 function HideProcessWindow() { }
 function OnCloseClick(duplicates) {
   if (duplicates == 'true') window.location = 'unprocessedlist.aspx?DEST=' + encodeURIComponent(new URLSearchParams(location.search).get('FDID')) + '&OPERATION=UPLOAD';
+  else if (parent.RefreshGrid) parent.RefreshGrid();   // the explorer hides the window and lists the folder again
   else if (parent.GeneralWindow) parent.GeneralWindow.Hide();
 }
 function AttachChosenFiles(input) {

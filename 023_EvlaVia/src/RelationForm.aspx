@@ -1,14 +1,16 @@
 <%@ Page Language="C#" AutoEventWireup="true" Inherits="EvlaVia.RelationForm" EnableEventValidation="false" %>
 <%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
 <%-- RelationForm (FID=<file or folder>): the items related to it, in the controls its code-behind declares (plainest
-     working markup). New posts "NewRelation<id>,<id>..." with the documents picked (typed here, as the document browser
-     would hand them), Delete posts "DeleteRelation<id>#<id>..." with the rows chosen in the grid. --%>
+     working markup). New opens the document browser and posts "NewRelation<id>,<id>..." with the documents picked,
+     Delete posts "DeleteRelation<id>#<id>..." with the rows chosen in the grid. --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>Relations</title><link rel="stylesheet" href="css/site.css" />
 <script type="text/javascript">
 function HideProcessWindow() { }
-function NewRelation() { var ids = document.getElementById('txtRelationIDs').value.replace(/\s/g, ''); if (ids != '') __doPostBack('', 'NewRelation' + ids); }
+// New relation: the document browser (several items) hands the chosen ids to AddDocs
+function OpenDocBrowser() { window.open('DocumentBrowser.aspx?openmode=3', 'DocBrowser', 'width=700,height=560'); }
+function AddDocs(ids) { if (ids) __doPostBack('', 'NewRelation' + ids); }
 function DeleteRelation() {
   var ids = [];
   document.querySelectorAll('#_GridviewRelation tr.dxgvFocusedRow').forEach(function (r) { ids.push(r.getAttribute('data-key')); });
@@ -20,7 +22,7 @@ function DeleteRelation() {
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
   <asp:UpdatePanel ID="UPRelation" runat="server" UpdateMode="Conditional"><ContentTemplate>
     <dx:ASPxMenu ID="ToolBarRelation" runat="server"><Items>
-      <dx:MenuItem Name="NewRelation" Text="New relation" NavigateUrl="javascript:void(document.getElementById('pnlNewRelation').style.display='block');" />
+      <dx:MenuItem Name="NewRelation" Text="New relation" NavigateUrl="javascript:OpenDocBrowser();" />
       <dx:MenuItem Name="DeleteRelation" Text="Remove relation" NavigateUrl="javascript:DeleteRelation();" />
     </Items></dx:ASPxMenu>
     <dx:ASPxGridView ID="_GridviewRelation" runat="server" KeyFieldName="FFID" AutoGenerateColumns="false"
@@ -33,7 +35,6 @@ function DeleteRelation() {
     </dx:ASPxGridView>
   </ContentTemplate></asp:UpdatePanel>
   <dx:ASPxPopupControl ID="WinDocBrowser" runat="server" HeaderText="Documents"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
-  <div id="pnlNewRelation" style="display:none">Document IDs (comma separated): <input type="text" id="txtRelationIDs" /> <input type="button" value="Relate" onclick="NewRelation();" /></div>
   <dx:ASPxPopupControl ID="ASPxPopupControl2" runat="server" />
 </form>
 </body>

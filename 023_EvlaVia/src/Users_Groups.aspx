@@ -24,6 +24,7 @@
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
   <dx:ASPxPopupControl ID="popupDeleteUser" runat="server" />
+  <dx:ASPxLabel ID="lblDeleteOwner" runat="server" Text="A deleted user's documents go to:" />
   <dx:ASPxComboBox ID="cmbUsers" runat="server" />
   <dx:ASPxButton ID="btnConfirmDelete" runat="server" AutoPostBack="false" Text="Delete" ClientSideEvents-Click="function(){var u=FocusedUser(), c=document.querySelector('[name=cmbUsers]'); if (u) Post('DELETE##' + u.index + ',1,' + (c ? c.value : ''));}" />
   <dx:ASPxButton ID="btnCancelDelete" runat="server" AutoPostBack="false" Text="Cancel" ClientSideEvents-Click="function(){var c=document.querySelector('[name=cmbUsers]'); if (c) c.selectedIndex=-1;}" />
@@ -41,23 +42,23 @@
   <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxPageControl ID="pageUsers" runat="server" />
   <dx:ASPxGridView ID="gvAllUsers" runat="server" OnDataBinding="gvAllUsers_DataBinding" OnHtmlRowPrepared="gvAllUsers_HtmlRowPrepared" />
-  <dx:ASPxLabel ID="lblNormalUserCnt" runat="server" />
+  <dx:ASPxLabel ID="lblNormalUserCnt" runat="server" Text="Users:" />
   <dx:ASPxLabel ID="lblNormalUserCntAns" runat="server" />
   <dx:ASPxButton ID="btnNew" runat="server" AutoPostBack="false" ClientSideEvents-Click="function(){ugUser(1, 'NormalUser', 'gvAllUsers');}" Text="New" />
   <dx:ASPxButton ID="btnEdit" runat="server" AutoPostBack="false" ClientSideEvents-Click="function(){ugUser(2, 'NormalUser', 'gvAllUsers');}" Text="Edit" />
   <dx:ASPxButton ID="btnDelete" runat="server" AutoPostBack="false" Text="Delete" ClientSideEvents-Click="function(){var u=FocusedUser(), c=document.querySelector('[name=cmbUsers]'); if (u) if (confirm('Delete ' + u.id + '? Its documents go to the user chosen above.')) Post('DELETE##' + u.index + ',1,' + (c ? c.value : ''));}" />
   <dx:ASPxGridView ID="gvADUsers" runat="server" OnDataBinding="gvADUsers_DataBinding" />
-  <dx:ASPxLabel ID="lblNormalADUserCnt" runat="server" />
+  <dx:ASPxLabel ID="lblNormalADUserCnt" runat="server" Text="Active Directory users:" />
   <dx:ASPxLabel ID="lblNormalADUserCntAns" runat="server" />
   <dx:ASPxButton ID="btnAdd" runat="server" AutoPostBack="false" Text="Add" ClientSideEvents-Click="function(){Post('VALIDATION');}" />
   <asp:UpdatePanel ID="UPListGroup" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxGridView ID="gvGroups" runat="server" OnDataBinding="gvGroups_DataBinding" />
-  <dx:ASPxButton ID="btnGrpNew" runat="server" AutoPostBack="false" ClientSideEvents-Click="function(){ugGroup(1);}" Text="GrpNew" />
-  <dx:ASPxButton ID="btnGrpEdit" runat="server" AutoPostBack="false" ClientSideEvents-Click="function(){ugGroup(2);}" Text="GrpEdit" />
-  <dx:ASPxButton ID="btnGrpDelete" runat="server" AutoPostBack="false" Text="GrpDelete" />
+  <dx:ASPxButton ID="btnGrpNew" runat="server" AutoPostBack="false" ClientSideEvents-Click="function(){ugGroup(1);}" Text="New group" />
+  <dx:ASPxButton ID="btnGrpEdit" runat="server" AutoPostBack="false" ClientSideEvents-Click="function(){ugGroup(2);}" Text="Edit group" />
+  <dx:ASPxButton ID="btnGrpDelete" runat="server" AutoPostBack="false" Text="Delete group" ClientSideEvents-Click="function(){if (!ugKey('gvGroups', 'GROUPID')) alert('Select a group.'); else if (confirm('Delete the group?')) Post('DELETE##0,2,');}" />
   <asp:UpdatePanel ID="UPExtUsers" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxGridView ID="gvExtUser" runat="server" OnDataBinding="gvExtUser_DataBinding" />
-  <dx:ASPxLabel ID="lblExtUserCnt" runat="server" />
+  <dx:ASPxLabel ID="lblExtUserCnt" runat="server" Text="External users:" />
   <dx:ASPxLabel ID="lblExtUserCntAns" runat="server" />
   <dx:ASPxButton ID="btnExtNew" runat="server" AutoPostBack="false" Text="New" />
   <dx:ASPxButton ID="btnExtEdit" runat="server" AutoPostBack="false" Text="Edit" />
@@ -65,40 +66,40 @@
   <asp:UpdatePanel ID="UPConUsers" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxPageControl ID="pageConUsers" runat="server" />
   <dx:ASPxGridView ID="gvConUsers" runat="server" OnDataBinding="gvConUsers_DataBinding" />
-  <dx:ASPxLabel ID="lblConcUserCnt" runat="server" />
+  <dx:ASPxLabel ID="lblConcUserCnt" runat="server" Text="Concurrent users:" />
   <dx:ASPxLabel ID="lblConcUserCntAns" runat="server" />
   <dx:ASPxButton ID="btnConNew" runat="server" AutoPostBack="false" Text="New" ClientSideEvents-Click="function(){Post('CONVALIDATION');}" />
   <dx:ASPxButton ID="btnConEdit" runat="server" AutoPostBack="false" Text="Edit" ClientSideEvents-Click="function(){ugUser(2, 'ConcurrentUser', 'gvConUsers');}" />
   <dx:ASPxButton ID="btnConcDelete" runat="server" AutoPostBack="false" Text="Delete" />
   <dx:ASPxGridView ID="gvConADUsers" runat="server" OnDataBinding="gvConADUsers_DataBinding" />
-  <dx:ASPxLabel ID="lblConcADUserCnt" runat="server" />
+  <dx:ASPxLabel ID="lblConcADUserCnt" runat="server" Text="Concurrent Active Directory users:" />
   <dx:ASPxLabel ID="lblConcADUserCntAns" runat="server" />
   <dx:ASPxButton ID="btnConAdd" runat="server" AutoPostBack="false" Text="Add" ClientSideEvents-Click="function(){Post('CONADVALIDATION');}" />
   <asp:UpdatePanel ID="UPConnecteduser" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxGridView ID="gvConnectedUser" runat="server" OnDataBinding="gvConnectedUser_DataBinding" />
-  <dx:ASPxLabel ID="lblConnectedUserCnt" runat="server" />
+  <dx:ASPxLabel ID="lblConnectedUserCnt" runat="server" Text="Connected users:" />
   <dx:ASPxLabel ID="lblConnectedUserCntAns" runat="server" />
   <dx:ASPxButton ID="btnRefreshConuser" runat="server" AutoPostBack="false" Text="Refresh" ClientSideEvents-Click="function(){Post('REFRESHCONNECTEDUSER');}" />
   <dx:ASPxButton ID="btnDeleteConUser" runat="server" AutoPostBack="false" Text="Disconnect" />
   <asp:UpdatePanel ID="UPConnectionLog" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-  <dx:ASPxLabel ID="lbltitel" runat="server" />
+  <dx:ASPxLabel ID="lbltitel" runat="server" Text="Connection log: delete the entries before" />
   <dx:ASPxDateEdit ID="dateeditlog" runat="server" />
   <dx:ASPxButton ID="btnDeleteLog" runat="server" AutoPostBack="false" Text="Delete log" ClientSideEvents-Click="function(){Post('DELETECONNECTIONLOG');}" />
   <dx:ASPxGridView ID="gvConnectionLog" runat="server" OnDataBinding="gvConnectionLog_DataBinding" OnHtmlRowPrepared="gvConnectionLog_HtmlRowPrepared" />
   <asp:UpdatePanel ID="upPanelLoginAttempts" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxPanel ID="ASPxPanel1" runat="server" />
-  <dx:ASPxCheckBox ID="chkLoginAttempts" runat="server" />
+  <dx:ASPxCheckBox ID="chkLoginAttempts" runat="server" Text="Lock a user out after this many failed sign-ins" />
   <dx:ASPxLabel ID="lblNote" runat="server" />
   <dx:ASPxSpinEdit ID="txtLoginAttempts" runat="server" />
   <dx:ASPxButton ID="btnSaveLoginAttempts" runat="server" AutoPostBack="false" Text="Save" ClientSideEvents-Click="function(){Post('LOGINATTEMPTS');}" />
   <dx:ASPxPanel ID="ASPxPanel2" runat="server" />
-  <dx:ASPxLabel ID="ASPxLabel1" runat="server" />
-  <dx:ASPxCheckBox ID="chkApp" runat="server" />
-  <dx:ASPxCheckBox ID="chkEmail" runat="server" />
-  <dx:ASPxCheckBox ID="chkRemem" runat="server" />
+  <dx:ASPxLabel ID="ASPxLabel1" runat="server" Text="Two-factor sign-in:" />
+  <dx:ASPxCheckBox ID="chkApp" runat="server" Text="Authenticator app" />
+  <dx:ASPxCheckBox ID="chkEmail" runat="server" Text="Code by e-mail" />
+  <dx:ASPxCheckBox ID="chkRemem" runat="server" Text="Remember the browser for (days)" />
   <dx:ASPxSpinEdit ID="spnRemem" runat="server" />
   <dx:ASPxButton ID="btnSaveTWOFASettings" runat="server" AutoPostBack="false" Text="Save" ClientSideEvents-Click="function(){Post('SAVETWOFASETTINGS');}" />
-  <dx:ASPxLabel ID="ASPxLabel2" runat="server" />
+  <dx:ASPxLabel ID="ASPxLabel2" runat="server" Text="Reset a user's two-factor sign-in:" />
   <dx:ASPxComboBox ID="cmbUser" runat="server" />
   <dx:ASPxButton ID="btnResetUserTwoFA" runat="server" AutoPostBack="false" Text="Reset" ClientSideEvents-Click="function(){Post('RESETUSERTWOFA');}" />
   <dx:ASPxPopupControl ID="GeneralWindow" runat="server" ClientInstanceName="_GeneralWindow" Width="900" Height="640"><dx:PopupControlContentControl ID="PopupControlContentControl4" runat="server" /></dx:ASPxPopupControl>

@@ -252,6 +252,7 @@ namespace DevExpress.Web
                 try { view = new DataView(view.Table, FilterExpression, view.Sort, view.RowStateFilter); src = view; } catch (Exception) { }
             }
             if (src != null) foreach (object o in src) rows.Add(o);
+            Selection.rows.RemoveWhere(i => i >= rows.Count);   // a selected row the new data no longer has is dropped
             if (Columns.Count == 0 && AutoGenerateColumns && src is DataView dv)
                 foreach (DataColumn c in dv.Table.Columns) Columns.Add(c.DataType == typeof(DateTime) ? (GridViewColumn)new GridViewDataDateColumn(c.ColumnName) : new GridViewDataTextColumn(c.ColumnName));   // a date field gets a date column
             SortRows();

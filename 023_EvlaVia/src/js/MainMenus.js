@@ -40,7 +40,7 @@ function OnMainMenuItemClick(s, e) {
     case 'TIRecycleBin': mnuOpen('RecycleBin.aspx', 'Recycle bin'); break;
     case 'TIEmailSender': mnuOpen('EmailSenderJobList.aspx', 'Email sender'); break;
     case 'TIUsersGroups': mnuOpen('Users_Groups.aspx', 'Users and groups'); break;
-    case 'TINewStatus': mnuOpen('FlagEntry.aspx', 'New status'); break;
+    case 'TINewStatus': mnuOpen('FlagEntry.aspx', 'New status', 'GeneralWindowNoRefresh'); break;   // FlagEntry closes it (parent._GeneralWindowNoRefresh)
     case 'TIOptions': mnuOpen('Option.aspx', 'Options'); break;   // its two-factor "Manage" opens TwoFAAuthApp
     case 'TIAuditTrail': mnuOpen('AuditTrail.aspx?FID=&Mode=1', 'Audit trail'); break;
     case 'TIWorkflows': mnuOpen('WFList.aspx', 'Workflows'); break;
