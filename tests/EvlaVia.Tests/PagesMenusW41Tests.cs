@@ -33,6 +33,7 @@ namespace EvlaVia.Tests
             Assert.DoesNotContain("Index was outside the bounds", page);
             Assert.DoesNotContain(">SaveTWOFASettings<", page);
             Assert.DoesNotContain("value=\"SaveTWOFASettings\"", page);
+            Assert.DoesNotContain("value=\"GrpNew\"", page);
         }
 
         [Fact]
