@@ -31,13 +31,16 @@
   <dx:ASPxGridViewExporter ID="exporter" runat="server" />
   <asp:UpdatePanel ID="UpdateTab" runat="server" UpdateMode="Conditional" OnUnload="UpdateTab_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxPanel ID="pnlMenu" runat="server" />
-  <p><a href="#" onclick="__doPostBack('', 'TabAllUsers'); return false;">Users</a> | <a href="#" onclick="__doPostBack('', 'FILLGROUPS'); return false;">Groups</a></p>
-  <dx:ASPxListBox ID="lstUG" runat="server" />
+  <%-- the page's lists (lstUG's value names the one the export menu writes), each filled by its post-back --%>
+  <dx:ASPxListBox ID="lstUG" runat="server" SelectedIndex="0" ClientSideEvents-SelectedIndexChanged="function(){ Post({ 'Users': 'TabAllUsers', 'Groups': 'FILLGROUPS', 'ExtUsers': 'FILLEXTUSERS', 'ConUsers': 'TabConUsers', 'Connected User': 'FILLCONNECTEDUSER', 'Connection Log': 'FILLCONNECTIONLOG' }[document.querySelector('[name=lstUG]').value]); }"><Items>
+    <dx:ListEditItem Text="Users" Value="Users" /><dx:ListEditItem Text="Groups" Value="Groups" /><dx:ListEditItem Text="External users" Value="ExtUsers" />
+    <dx:ListEditItem Text="Concurrent users" Value="ConUsers" /><dx:ListEditItem Text="Connected users" Value="Connected User" /><dx:ListEditItem Text="Connection log" Value="Connection Log" />
+  </Items></dx:ASPxListBox>
   <dx:ASPxPanel ID="pnlTitle" runat="server" />
   <dx:ASPxImage ID="imgTitle" runat="server" />
   <dx:ASPxLabel ID="lblTitle" runat="server" />
   <asp:UpdatePanel ID="UpdatePanel3" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-  <dx:ASPxMenu ID="mnuExporter" runat="server" AutoPostBack="true" OnItemClick="mnuExporter_ItemClick"><Items><dx:MenuItem Name="PDF" Text="PDF" /><dx:MenuItem Name="XLS" Text="XLS" /><dx:MenuItem Name="XLSX" Text="XLSX" /><dx:MenuItem Name="RTF" Text="RTF" /><dx:MenuItem Name="CSV" Text="CSV" /></Items></dx:ASPxMenu>
+  <dx:ASPxMenu ID="mnuExporter" runat="server" AutoPostBack="true" OnItemClick="mnuExporter_ItemClick"><Items><dx:MenuItem Name="TIPDF" Text="PDF" /><dx:MenuItem Name="TIXLS" Text="XLS" /><dx:MenuItem Name="TIXLSX" Text="XLSX" /><dx:MenuItem Name="TIRTF" Text="RTF" /><dx:MenuItem Name="TICSV" Text="CSV" /></Items></dx:ASPxMenu>
   <dx:ASPxPageControl ID="pgCtrlUG" runat="server" />
   <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxPageControl ID="pageUsers" runat="server" />
