@@ -83,6 +83,7 @@ namespace EvlaVia.Tests
                 string verify = Get("TwoFAVerify.aspx");
                 Assert.Contains("Verification failed", Send("TwoFAVerify.aspx", verify, "__EVENTARGUMENT", "VerifyCode##000000##false").Content.ReadAsStringAsync().Result);
                 Assert.EndsWith("Default.aspx", Send("TwoFAVerify.aspx", verify, "__EVENTARGUMENT", "VerifyCode##" + Totp(secret, System.DateTime.UtcNow) + "##false").Headers.Location.OriginalString);
+                Assert.EndsWith("Main.aspx", http.GetAsync(site.Url + "Default.aspx").Result.Headers.Location.OriginalString);   // verified: on to the explorer
             }
             finally { Sql("UPDATE SERVERSETTINGS SET TAGVAL = 'FALSE' WHERE TAGNAME = '2FA_ENABLE'"); }
         }

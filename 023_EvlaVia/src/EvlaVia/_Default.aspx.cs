@@ -26,6 +26,9 @@ namespace EvlaVia
         {
             if (!IsPostBack && Session["dtUserSetting"] != null && Request.QueryString["logout"] == "1")
                 Common.LogOut();
+            // back from the two-factor page (TwoFAVerify marks the signed-in user verified): on to the explorer
+            else if (!IsPostBack && Session["dtUserSetting"] is DataTable signedIn && signedIn.Rows.Count > 0 && Session["TWOFAVERIFIED"] as string == ModMain.EncryptString("TRUE♠" + signedIn.Rows[0]["USERID"], "<ENCRYPTION_KEY>"))
+                Response.Redirect("Main.aspx");
         }
 
         protected void btnLogin_Click(object sender, EventArgs e)
