@@ -26,7 +26,7 @@
   <div id="Maindiv" runat="server">
     <div id="TwoFA_Title" runat="server">Set up two-factor sign-in</div>
   <dx:ASPxBinaryImage ID="ImgQRPic" runat="server" />
-  <input type="text" id="lblSecretCode1" runat="server" />
+  <span>Scan the code with the authenticator app, or type this key into it:</span> <input type="text" id="lblSecretCode1" runat="server" />
   <p>Enter the code the app shows: <input type="text" id="txtAppCode" autocomplete="off" />
     <button type="button" onclick="VerifyAppCode();">Verify</button> <span id="lblVerify"></span></p>
   <asp:UpdatePanel ID="UPTwoFA" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
