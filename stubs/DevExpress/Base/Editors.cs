@@ -539,6 +539,8 @@ namespace DevExpress.XtraEditors
         protected override Control CreatePopupContent()
         {
             cal = new MonthCalendar { MaxSelectionCount = 1 };
+            // Mono makes a day cell Font.Height high and libgdiplus draws no line taller than its box: no day showed
+            while (TextRenderer.MeasureText("30", cal.Font).Height > cal.Font.Height && cal.Font.Size > 6) cal.Font = new Font(cal.Font.FontFamily, cal.Font.Size - 0.25f, cal.Font.Style);
             if (EditValue is DateTime d && d > cal.MinDate && d < cal.MaxDate) cal.SetDate(d);
             cal.DateSelected += (s, e) => ClosePopup();
             cal.KeyDown += (s, e) => { if (e.KeyCode == Keys.Escape) CancelPopup(); };
