@@ -8,6 +8,10 @@ Partial Class frmEmailCaptureRules
     Friend WithEvents cmbIsContain As DevExpress.XtraEditors.ComboBoxEdit
     Friend WithEvents cmbAttachments As DevExpress.XtraEditors.ComboBoxEdit
     Friend WithEvents lblAttachments As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblAtchCondition As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblAtchValue As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblAtchFolder As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblAtchFields As DevExpress.XtraEditors.LabelControl
     Friend WithEvents ckbAttachment As DevExpress.XtraEditors.CheckEdit
     Friend WithEvents DynamicMenu As DevExpress.XtraBars.PopupMenu
     Friend WithEvents barClear As DevExpress.XtraBars.BarButtonItem

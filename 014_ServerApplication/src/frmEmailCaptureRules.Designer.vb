@@ -138,6 +138,10 @@ Partial Class frmEmailCaptureRules
         Me.cmbIsContain = New DevExpress.XtraEditors.ComboBoxEdit()
         Me.cmbAttachments = New DevExpress.XtraEditors.ComboBoxEdit()
         Me.lblAttachments = New DevExpress.XtraEditors.LabelControl()
+        Me.lblAtchCondition = New DevExpress.XtraEditors.LabelControl()
+        Me.lblAtchValue = New DevExpress.XtraEditors.LabelControl()
+        Me.lblAtchFolder = New DevExpress.XtraEditors.LabelControl()
+        Me.lblAtchFields = New DevExpress.XtraEditors.LabelControl()
         Me.ckbAttachment = New DevExpress.XtraEditors.CheckEdit()
         Me.PictureEdit3 = New DevExpress.XtraEditors.PictureEdit()
         Me.imgProfProp = New DevExpress.Utils.ImageCollection(Me.components)
@@ -1005,6 +1009,10 @@ Partial Class frmEmailCaptureRules
         Me.grpEmailFilling.Controls.Add(Me.cmbIsContain)
         Me.grpEmailFilling.Controls.Add(Me.cmbAttachments)
         Me.grpEmailFilling.Controls.Add(Me.lblAttachments)
+        Me.grpEmailFilling.Controls.Add(Me.lblAtchCondition)
+        Me.grpEmailFilling.Controls.Add(Me.lblAtchValue)
+        Me.grpEmailFilling.Controls.Add(Me.lblAtchFolder)
+        Me.grpEmailFilling.Controls.Add(Me.lblAtchFields)
         Me.grpEmailFilling.Controls.Add(Me.ckbAttachment)
         resources.ApplyResources(Me.grpEmailFilling, "grpEmailFilling")
         Me.grpEmailFilling.Name = "grpEmailFilling"
@@ -1125,6 +1133,26 @@ Partial Class frmEmailCaptureRules
         '
         resources.ApplyResources(Me.lblAttachments, "lblAttachments")
         Me.lblAttachments.Name = "lblAttachments"
+        '
+        'lblAtchCondition
+        '
+        resources.ApplyResources(Me.lblAtchCondition, "lblAtchCondition")
+        Me.lblAtchCondition.Name = "lblAtchCondition"
+        '
+        'lblAtchValue
+        '
+        resources.ApplyResources(Me.lblAtchValue, "lblAtchValue")
+        Me.lblAtchValue.Name = "lblAtchValue"
+        '
+        'lblAtchFolder
+        '
+        resources.ApplyResources(Me.lblAtchFolder, "lblAtchFolder")
+        Me.lblAtchFolder.Name = "lblAtchFolder"
+        '
+        'lblAtchFields
+        '
+        resources.ApplyResources(Me.lblAtchFields, "lblAtchFields")
+        Me.lblAtchFields.Name = "lblAtchFields"
         '
         'ckbAttachment
         '

@@ -35,6 +35,18 @@ namespace DevExpress.XtraEditors
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public ScaleDPIInfo ScaleDPI => new ScaleDPIInfo(this);
         public FormIconOptions IconOptions { get; }
+        // Windows centres a dialog shown without an owner over the active window; Mono without a window manager knows
+        // none and put it at the screen's top-left: the last shown window stands in for it
+        protected override void OnLoad(EventArgs e)
+        {
+            if (Modal && Owner == null && StartPosition == FormStartPosition.CenterParent)
+            {
+                Form p = null;
+                foreach (Form f in Application.OpenForms) if (f != this && f.Visible) p = f;
+                if (p != null) Location = new Point(p.Left + (p.Width - Width) / 2, p.Top + (p.Height - Height) / 2);
+            }
+            base.OnLoad(e);
+        }
     }
     public class FormIconOptions
     {
