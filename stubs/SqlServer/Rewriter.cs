@@ -218,7 +218,7 @@ namespace SqlServerStandIn
                             case "@@ERROR": return "0";
                             case "@@SPID": return "51";
                             case "@@SERVERNAME": case "@@SERVICENAME": return "'STANDIN'";
-                            case "@@VERSION": return "'Microsoft SQL Server 2022 (stand-in)'";
+                            case "@@VERSION": return "'Microsoft SQL Server 2022 (RTM) - 16.0.1000.6 (X64) stand-in'";
                         }
                         if (k.S.StartsWith("@@")) return "NULL";
                         var tv = F.Table(k.S); if (tv != null) return Q(tv);
