@@ -22,6 +22,7 @@ Partial Class frmEmailCaptureRules
     Friend WithEvents GroupControl2 As DevExpress.XtraEditors.GroupControl
     Friend WithEvents drpDynamicFields As DevExpress.XtraEditors.DropDownButton
     Friend WithEvents lblEml As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblEmlFolder As DevExpress.XtraEditors.LabelControl
     Friend WithEvents txtFilename As DevExpress.XtraEditors.TextEdit
     Friend WithEvents lblFileName As DevExpress.XtraEditors.LabelControl
     Friend WithEvents ckbEmailAppendTimeStamp As DevExpress.XtraEditors.CheckEdit

@@ -103,6 +103,7 @@ Partial Class frmEmailCaptureRules
         Me.drpDynamicFields = New DevExpress.XtraEditors.DropDownButton()
         Me.DynamicMenu = New DevExpress.XtraBars.PopupMenu(Me.components)
         Me.lblEml = New DevExpress.XtraEditors.LabelControl()
+        Me.lblEmlFolder = New DevExpress.XtraEditors.LabelControl()
         Me.txtFilename = New DevExpress.XtraEditors.TextEdit()
         Me.lblFileName = New DevExpress.XtraEditors.LabelControl()
         Me.ckbEmailAppendTimeStamp = New DevExpress.XtraEditors.CheckEdit()
@@ -835,6 +836,7 @@ Partial Class frmEmailCaptureRules
         Me.GroupControl2.Controls.Add(Me.ckbEmbededEmail)
         Me.GroupControl2.Controls.Add(Me.cmbPDF)
         Me.GroupControl2.Controls.Add(Me.btnEmailPDF)
+        Me.GroupControl2.Controls.Add(Me.lblEmlFolder)
         resources.ApplyResources(Me.GroupControl2, "GroupControl2")
         Me.GroupControl2.Name = "GroupControl2"
         '
@@ -855,6 +857,11 @@ Partial Class frmEmailCaptureRules
         '
         resources.ApplyResources(Me.lblEml, "lblEml")
         Me.lblEml.Name = "lblEml"
+        '
+        'lblEmlFolder
+        '
+        resources.ApplyResources(Me.lblEmlFolder, "lblEmlFolder")
+        Me.lblEmlFolder.Name = "lblEmlFolder"
         '
         'txtFilename
         '
