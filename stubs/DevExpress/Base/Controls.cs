@@ -159,6 +159,8 @@ namespace DevExpress.XtraEditors
             set { sizeMode = value; AutoSize = value == LabelAutoSizeMode.Default || value == LabelAutoSizeMode.Horizontal; if (value == LabelAutoSizeMode.Vertical) FitHeight(); }
         }
         public override string Text { get => base.Text; set { base.Text = value; if (sizeMode == LabelAutoSizeMode.Vertical) FitHeight(); } }
+        // Mono leaves a bordered label's frame out of its size: the text line no longer fits inside and libgdiplus drew none
+        public override Size GetPreferredSize(Size proposedSize) => base.GetPreferredSize(proposedSize) + (base.BorderStyle == System.Windows.Forms.BorderStyle.None ? Size.Empty : new Size(2, 2));
         void FitHeight() { if (Width > 0) Height = TextRenderer.MeasureText(Text ?? "", Font, new Size(Width, int.MaxValue), TextFormatFlags.WordBreak).Height + 2; }
         protected override void OnSizeChanged(EventArgs e) { base.OnSizeChanged(e); if (sizeMode == LabelAutoSizeMode.Vertical) { var h = TextRenderer.MeasureText(Text ?? "", Font, new Size(Width, int.MaxValue), TextFormatFlags.WordBreak).Height + 2; if (h != Height) Height = h; } }
         void ApplyTextOptions()
