@@ -49,6 +49,7 @@ namespace EvlaVia.Tests
             string shown = Post(page, form, "__EVENTTARGET", "gvEvent");
             Assert.Matches("<td[^>]*>offer.txt</td>", shown);
             Assert.Matches("<td[^>]*>Contracts\\\\offer.txt</td>", shown);
+            Assert.Matches("<td[^>]*>Renamed</td>", shown);   // event 6 under its own name
         }
 
         [Fact]
