@@ -41,6 +41,7 @@ cp "$src"/*.aspx "$src"/*.ashx "$src"/*.svc "$src/Global.asax" "$src/Web.config"
 mkdir -p "$site/Controls" && cp "$src"/Controls/*.ascx "$site/Controls/"
 mkdir -p "$site/eForms" && cp "$src"/eForms/* "$site/eForms/"   # the e-form pages (eForms/DataCollect.aspx ...)
 mkdir -p "$site/SignRequest" && cp "$src"/SignRequest/*.aspx "$src"/SignRequest/*.html "$site/SignRequest/"   # Sign.html: the signing pad
+ln -s ../Upload "$site/SignRequest/Upload"   # the signing (Main.sign_document) writes to "Upload" beside the page that calls it
 mkdir -p "$site/web_Digi_Sign" && cp "$src"/web_Digi_Sign/*.aspx "$site/web_Digi_Sign/"
 cp -r "$src/App_Themes" "$src/images" "$src/css" "$src/js" "$site/"
 # the installer's part: it records that it made the site (InstallbyUs, read by 017's service grid)

@@ -58,6 +58,7 @@ namespace EvlaVia.Tests
             http.GetStringAsync(site.Url + "Main.aspx").Wait();
             const string page = "NewUser.aspx?ACTIONTYPE=1&UserType=NormalUser";
             string form = http.GetStringAsync(site.Url + page).Result;
+            Assert.DoesNotContain("Index was outside", form);   // the refused counts open the form without an error
             string saved = Post(page, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SAVE" }, { "cmbAuth", "0" }, { "txtUser", "CLERK2" }, { "txtPswd", "Secret#12345" }, { "txtConPswd", "Secret#12345" }, { "txtFullName", "Clerk Two" } });
             Assert.Contains("The licence allows no more users of this kind.", saved);
         }

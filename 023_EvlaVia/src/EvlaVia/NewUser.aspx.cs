@@ -1549,6 +1549,8 @@ namespace EvlaVia
             try
             {
                 string[] allUserKey = clsSocket.GETALLUSERCOUNT().Split(',');
+                if (allUserKey.Length < 8)
+                    return;   // the licence server gave no counts: none are allowed (the counts stay 0)
                 dv_blnTrail = Convert.ToBoolean(allUserKey[1]);
                 dv_blnTrail = !dv_blnTrail;
                 str_NoOfUsers = Convert.ToInt32(allUserKey[2]);
