@@ -196,7 +196,17 @@ namespace WebManager
             this.gvBinding.GridControl = this.gcBinding;
             this.gcBinding.Size = new System.Drawing.Size(560, 150);
             this.gdShare.ToolTipController = this.ttcShare;
-            for (int i = 0; i < 13; i++) this.imgIIService.Images.Add(new System.Drawing.Bitmap(16, 16));
+            // the service grid's buttons drawn plainly: Start (6; greyed 10), Stop (7; greyed 12), Restart (8)
+            for (int i = 0; i < 13; i++)
+            {
+                var image = new System.Drawing.Bitmap(16, 16);
+                using (var g = System.Drawing.Graphics.FromImage(image))
+                using (var pen = new System.Drawing.Pen(i == 6 ? System.Drawing.Color.Green : i == 7 ? System.Drawing.Color.Firebrick : i == 8 ? System.Drawing.Color.SteelBlue : System.Drawing.Color.Silver, 2))
+                    if (i == 6 || i == 10) g.FillPolygon(pen.Brush, new[] { new System.Drawing.Point(4, 2), new System.Drawing.Point(13, 8), new System.Drawing.Point(4, 14) });
+                    else if (i == 7 || i == 12) g.FillRectangle(pen.Brush, 4, 4, 9, 9);
+                    else if (i == 8) g.DrawArc(pen, 3, 3, 10, 10, 30, 300);
+                this.imgIIService.Images.Add(image);
+            }
             // the tree beside the tabs: one node per page, matched by caption in trMain_FocusedNodeChanged
             this.col.Caption = "Settings";
             this.col.FieldName = "Settings";
