@@ -254,8 +254,7 @@ namespace DevExpress.XtraEditors
             foreach (var b in buttons) { Controls.Remove(b); b.Dispose(); }
             buttons.Clear(); map.Clear();
             var p = Properties;
-            box.Visible = p.TextEditStyle != TextEditStyles.HideTextEditor;
-            if (p.TextEditStyle == TextEditStyles.DisableTextEditor) { box.ReadOnly = true; if (!p.ReadOnly && !p.Appearance.Options.UseBackColor) box.BackColor = SystemColors.Window; }
+            if (p.TextEditStyle != TextEditStyles.Standard) { box.ReadOnly = true; if (!p.ReadOnly && !p.Appearance.Options.UseBackColor) box.BackColor = SystemColors.Window; }
             for (int i = p.Buttons.Count - 1; i >= 0; i--)
             {
                 var eb = p.Buttons[i];
