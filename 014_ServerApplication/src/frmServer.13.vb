@@ -823,6 +823,8 @@ Partial Public Class frmServer
             gv.Columns(cols(i)).Caption = caps(i)
             gv.Columns(cols(i)).VisibleIndex = i
         Next
+        ' Grids that do not share their width among the columns get each column as wide as its caption and values.
+        If Not gv.OptionsView.ColumnAutoWidth Then gv.BestFitColumns()
     End Sub
 
     ''' <summary>
