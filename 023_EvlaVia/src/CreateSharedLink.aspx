@@ -20,19 +20,21 @@
       <dx:ASPxCheckBox ID="chkPassword" runat="server" Text="Require password" />
       <dx:ASPxTextBox ID="txtPassword" runat="server" Password="true" OnPreRender="txtPassword_PreRender" /><dx:ASPxTextBox ID="txtPasswordShow" runat="server" ClientVisible="false" /><br />
       <dx:ASPxCheckBox ID="chkDisableDownload" runat="server" Text="Disable download" /><br />
-      <dx:ASPxCheckBox ID="chkExpiry" runat="server" Text="Expires on" /> <dx:ASPxDateEdit ID="dtExpiry" runat="server" /><br />
+      <dx:ASPxCheckBox ID="chkExpiry" runat="server" Text="Expires on" /> <dx:ASPxDateEdit ID="dtExpiry" runat="server" /></td></tr>
+    <tr id="tr6" runat="server"><td colspan="2">
       <dx:ASPxCheckBox ID="chkWatermarkPDF" runat="server" Text="Watermark PDF" />
       <div id="divComments" runat="server"><dx:ASPxImage ID="ImgWatermark" runat="server" /><dx:ASPxHint ID="hintWatermark" runat="server" />
         <dx:ASPxComboBox ID="txtWatermarkpdf" runat="server" /><dx:ASPxMenu ID="ASPxMenu1" runat="server"><Items><dx:MenuItem Text="Insert"><Items><dx:MenuItem Name="miIndexValues" Text="Index values" /></Items></dx:MenuItem></Items></dx:ASPxMenu></div>
     </td></tr>
-    <tr id="tr6" runat="server"><td><dx:ASPxLabel ID="ASPxLabel3" runat="server" Text="Recipients" /></td>
+    <%-- a resend (MODE R) hides the rows tr1-tr8: it asks for the recipients, subject and comments alone --%>
+    <tr><td><dx:ASPxLabel ID="ASPxLabel3" runat="server" Text="Recipients" /></td>
       <td><dx:ASPxLabel ID="ASPxLabel4" runat="server" /><dx:ASPxTextBox ID="txtemail" runat="server" ClientVisible="false" /><dx:ASPxTokenBox ID="tknEmail" runat="server" /></td></tr>
     <tr><td><dx:ASPxLabel ID="ASPxLabel5" runat="server" Text="Subject" /></td><td><dx:ASPxTextBox ID="txtSubject" runat="server" /></td></tr>
     <tr><td><dx:ASPxLabel ID="ASPxLabel6" runat="server" Text="Comments" /></td><td><dx:ASPxMemo ID="txtShareComments" runat="server" /></td></tr>
-    <tr id="tr7" runat="server"><td colspan="2">
+    <tr><td colspan="2">
       <dx:ASPxButton ID="btnShare" runat="server" Text="Share" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('','SHARE##');}" />
-      <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(){CloseSharedWindow();}" />
-      <dx:ASPxButton ID="btnAddMore" runat="server" Text="Add more" AutoPostBack="false" /></td></tr>
+      <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(){CloseSharedWindow();}" /></td></tr>
+    <tr id="tr7" runat="server"><td colspan="2"><dx:ASPxButton ID="btnAddMore" runat="server" Text="Add more" AutoPostBack="false" /></td></tr>
     <tr id="tr8" runat="server"><td colspan="2">
       <asp:UpdatePanel ID="UPFiles" runat="server" UpdateMode="Conditional"><ContentTemplate>
         <dx:ASPxGridView ID="GrdAttachments" runat="server" KeyFieldName="FILEQUEUEID" OnDataBinding="GrdMain_DataBinding">

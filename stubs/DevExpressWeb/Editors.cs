@@ -197,6 +197,7 @@ namespace DevExpress.Web
         public bool Selected { get; set; }
         public int Index { get; internal set; }
         public object DataItem { get; set; }
+        public override string ToString() { return Text; }   // as DevExpress's item: its text
         public object GetFieldValue(string field)
         {
             if (DataItem is DataRowView rv) return rv.Row.Table.Columns.Contains(field) ? rv[field] : null;
@@ -264,8 +265,11 @@ namespace DevExpress.Web
         {
             // the items kept from the request before (ListState.cs) are the list's again once a place in it is asked for
             get { if (KeptItem() != null) RestoreKept(); return Value == null ? -1 : Items.IndexOfValue(Value); }
-            set { Value = value >= 0 && value < Items.Count ? Items[value].Value : null; }
+            set { Value = value >= 0 && value < Items.Count ? Items[value].Value : null; markupIndex = value >= Items.Count ? value : -1; }
         }
+        // an index set before the items are there (markup: SelectedIndex="0" ahead of its Items) is taken once they are
+        int markupIndex = -1;
+        protected override void OnInit(EventArgs e) { base.OnInit(e); if (markupIndex >= 0 && markupIndex < Items.Count) SelectedIndex = markupIndex; }
         public ListEditItem SelectedItem
         {
             get { int i = SelectedIndex; return i < 0 ? KeptItem() : Items[i]; }

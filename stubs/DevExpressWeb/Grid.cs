@@ -32,7 +32,9 @@ namespace DevExpress.Web
         public string Name { get; set; }
         public string Caption { get; set; }
         public bool Visible { get; set; } = true;
-        public int VisibleIndex { get; set; }
+        int visibleIndex;
+        // as in DevExpress, a column given a place (0 or more) shows; -1 leaves it as it was
+        public int VisibleIndex { get { return visibleIndex; } set { visibleIndex = value; if (value >= 0) Visible = true; } }
         public Unit Width { get; set; }
         public int Index { get; internal set; }
         public ASPxGridView Grid { get; internal set; }
@@ -192,7 +194,7 @@ namespace DevExpress.Web
         public ASPxGridView() { Columns = new GridViewColumnCollection { Grid = this }; Selection = new GridViewSelection(this); }
         public object DataSource { get; set; }
         public string DataSourceID { get; set; }
-        public string KeyFieldName { get; set; }
+        public string KeyFieldName { get { return ViewState["kf"] as string; } set { ViewState["kf"] = value; } }   // kept across post-backs, as ClientVisible
         public string PreviewFieldName { get; set; }
         public string FilterExpression { get; set; }
         public GridViewColumnCollection Columns { get; }

@@ -150,6 +150,8 @@ namespace EvlaVia
                 objDB.closeConnection();
                 GrdShare.BeginUpdate();
                 GrdShare.Columns.Clear();
+                // the link toolbar (js/MainMenus.js) acts on the focused row's link
+                GrdShare.KeyFieldName = "TOKENID";
                 GrdShare.DataSource = dtLinks;
                 GrdShare.FilterExpression = "";
 
@@ -359,6 +361,8 @@ namespace EvlaVia
                 objDB.closeConnection();
                 GrdShare.BeginUpdate();
                 GrdShare.Columns.Clear();
+                // the link toolbar (js/MainMenus.js) acts on the focused row's link
+                GrdShare.KeyFieldName = "TOKENID";
                 GrdShare.DataSource = dtLinks;
 
                 GrdShare.FilterExpression = "";

@@ -42,10 +42,10 @@ function ShowNotesPanel() {
   if (id) window.open('DocNotes-RightPnl.aspx?FID=' + encodeURIComponent(id), 'DocNotes', 'width=420,height=520');
 }
 // the tree's focused node: its key is the first of the path the tree posts (TreeMain_FK); the workflow lists
-// (WFLOW...) are filled by "FillGrid##", the other nodes by the explorer's refresh
+// (WFLOW...) and the link lists (MWSL-SL/RL/SR) are filled by "FillGrid##", the other nodes by the explorer's refresh
 function TreeMain_FocusedNodeChanged() {
   var key = (field('TreeMain_FK').value || '').split('|')[0];
-  __doPostBack('', /^WF/.test(key) ? 'FillGrid##' : 'FillGrid_EXPLORERMODE##');
+  __doPostBack('', /^(WF|MWSL-)/.test(key) ? 'FillGrid##' : 'FillGrid_EXPLORERMODE##');
 }
 // the workflow grid's context menu acts on its focused row (the instance; a row clicked is focused by the grid's
 // post-back): the pages open in WFProcessWindow

@@ -17,8 +17,20 @@ function mnuOpen(url, header, win) {
   w.SetContentUrl(url); w.Show();
   if (!e.querySelector('.mnuClose')) { var x = document.createElement('a'); x.href = '#'; x.className = 'mnuClose'; x.textContent = '\u2715'; x.style.cssText = 'float:right;padding:2px 8px'; x.onclick = function () { w.Hide(); return false; }; e.insertBefore(x, e.firstChild); }
 }
-// a grid item's owner (OWNERID of the grid's cp_values, "ID|...|OWNERID|..."); a tree folder's is not in the page
-function mnuOwner(id) { var v = (window.GrdMain && GrdMain.cp_values || []).filter(function (r) { return r.split('|')[0] == id; })[0]; return v ? v.split('|')[7] : ''; }
+// a grid item's value of the grid's cp_values ("ID|...|OWNERID|ICON|TOKENID|..."): its owner (7), its public link (9);
+// a tree folder's is not in the page
+function mnuValue(id, i) { var v = (window.GrdMain && GrdMain.cp_values || []).filter(function (r) { return r.split('|')[0] == id; })[0]; return v ? v.split('|')[i] : ''; }
+// the link lists (GrdShare): the focused row's link; the list filled again, the live or the expired one as shown (the
+// expired one's toolbar offers Delete, the requests' history Signing certificate), or the other one (flip: the
+// Show/hide buttons; cmbSR: the signature requests' days)
+function mnuToken() { var r = document.querySelector('#GrdShare tr.dxgvFocusedRow'); return r ? r.getAttribute('data-key') : ''; }
+function mnuLinks(flip) {
+  var lt = mnuTreeID().replace('MWSL-', ''), d = document.querySelector('#SharedLinkToolbar [data-item-name="' + (lt == 'SR' ? 'TISIGNCERT' : 'TIDELETESL') + '"]');
+  var v = !!(d && d.offsetParent) != !!flip ? 'E' : 'A';
+  HideGeneralWindow();
+  __doPostBack('', { SL: 'FILLSHARELINK##' + v, RL: 'FILLREQUESTLINK##' + v, SR: 'FILLSIGNREQUEST##' + v + document.getElementById('cmbSR').value }[lt] || 'FillGrid##');
+}
+document.addEventListener('click', function (x) { if (/^btnShowHide(Link|SR)$/.test(x.target.id)) { x.preventDefault(); mnuLinks(true); } });
 function mnuNeed(id, what) { if (!id) alert('Select ' + (what || 'a folder or file') + ' first.'); return !!id; }
 
 // ToolbarMain (ClientSideEvents ItemClick), ContextMenuMainGrid (a grid row) and ContextMenuEmptyGrid (the tree's folder)
@@ -53,7 +65,7 @@ function OnMainMenuItemClick(s, e) {
     case 'Security': if (mnuNeed(it.id)) mnuOpen('AddSecurity.aspx?MODE=N&FFID=' + q(it.id), 'Security'); break;
     case 'Relation': if (mnuNeed(it.id, 'a file')) mnuOpen('RelationForm.aspx?FID=' + q(it.id), 'Relations'); break;
     case 'Ownership': if (mnuNeed(it.id)) mnuOpen('Ownership.aspx?FFID=' + q(it.id) + '&OWNERSHIPID=', 'Ownership'); break;
-    case 'ChangeOwner': if (mnuNeed(it.id)) mnuOpen('ChangeOwner.aspx?FFID=' + q(it.id) + '&OWNERID=' + q(mnuOwner(it.id)), 'Change owner'); break;
+    case 'ChangeOwner': if (mnuNeed(it.id)) mnuOpen('ChangeOwner.aspx?FFID=' + q(it.id) + '&OWNERID=' + q(mnuValue(it.id, 7)), 'Change owner'); break;
     case 'NewVersion': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('ImportNewVersion.aspx?FID=' + q(mnuRowID()) + '&FName=' + q(mnuCell('NAME')), 'New version'); break;
     // check out / undo check-out: Main's page methods, then the grid again (its lock icon)
     case 'CheckOut': case 'UndoCheckOut': if (mnuNeed(mnuRowID(), 'a file')) mnuPage(n == 'CheckOut' ? 'CheckOutFile' : 'UndoCheckOutFile', { FileID: mnuRowID(), FileName: mnuCell('NAME') }).then(function (r) { if (r != 'SUCCESS') alert(r); RefreshGrid(); }); break;
@@ -66,9 +78,22 @@ function OnMainMenuItemClick(s, e) {
     // links of the grid's item (else the tree's folder): shared link, public link (SHARELINK), signature request; a
     // request link uploads into the tree's folder; the pages close through the functions below
     case 'TINEWSL': it = mnuItem(); if (mnuNeed(it.id)) mnuOpen('CreateSharedLink.aspx?MODE=N&FFID=' + q(it.id), 'Shared link'); break;
-    case 'PublicLink': if (mnuNeed(it.id)) mnuOpen('SharedLinkConfig.aspx?MODE=N&FFID=' + q(it.id) + '&TOKENID=&NAMEPATH=' + q(it.name), 'Public link'); break;
+    case 'PublicLink': if (mnuNeed(it.id)) mnuOpen('SharedLinkConfig.aspx?MODE=' + (mnuValue(it.id, 9) ? 'E' : 'N') + '&FFID=' + q(it.id) + '&TOKENID=' + q(mnuValue(it.id, 9)) + '&NAMEPATH=' + q(it.name), 'Public link'); break;
     case 'TINEWRL': if (mnuNeed(fd, 'a folder')) mnuOpen('createreqlink.aspx?MODE=N&LOC=' + q(fd), 'Request link'); break;
     case 'TINEWSR': if (mnuNeed(mnuRowID(), 'a PDF file')) mnuOpen('CreateSignRequest.aspx?MODE=N&LOC=' + q(mnuRowID()), 'Signature request'); break;
+    // the link lists' toolbar (tree MWSL-SL shared links, MWSL-RL request links, MWSL-SR signature requests): the focused
+    // row's link is edited or resent on its page, expired, deleted or cancelled by Main's page methods (the list then
+    // again), its history, summary or signing certificate shown
+    case 'TIEDITSL': case 'TIRESENDSL': case 'TIEXPIRYSL': case 'TIDELETESL': case 'TIREPORTSL': case 'TISUMMARYSR': case 'TICANCELREQSR': case 'TISIGNCERT':
+      var tk = mnuToken(), lt = fd.replace('MWSL-', ''), page = lt == 'RL' ? 'createreqlink.aspx' : 'CreateSharedLink.aspx';
+      if (!mnuNeed(tk, 'a link')) break;
+      if (n == 'TIEDITSL' || n == 'TIRESENDSL' && lt != 'SR') mnuOpen(page + '?MODE=' + (n == 'TIEDITSL' ? 'E' : 'R') + '&TOKENID=' + q(tk), e.item.GetText());
+      else if (n == 'TIRESENDSL') mnuPage('ResendLinkSignReq', { tokenid: tk }).then(function (r) { alert(r); mnuLinks(); });
+      else if (n == 'TIEXPIRYSL' || n == 'TIDELETESL') { if (confirm((n == 'TIDELETESL' ? 'Delete' : 'Expire') + ' this link?')) mnuPage('Delete_ExpireSharedLink', { TokenID: tk, Mode: n == 'TIDELETESL' ? 'D' : 'E', LinkType: lt }).then(function (r) { if (r != 'T') alert('The link was not changed.'); mnuLinks(); }); }
+      else if (n == 'TICANCELREQSR') { if (confirm('Cancel this signature request?')) mnuPage('CancelSignRequest', { tokenid: tk }).then(function () { mnuLinks(); }); }
+      else if (n == 'TISUMMARYSR') mnuOpen('SignReqSummary.aspx?tokenid=' + q(tk), e.item.GetText());
+      else mnuOpen('rptShareHistory.aspx?LINK=' + (n == 'TISIGNCERT' ? 'SR' : lt) + '&TOKENID=' + q(tk), e.item.GetText());
+      break;
     case 'Clear Status': if (mnuNeed(it.id)) __doPostBack('', 'ClearStatus##' + it.id); break;
     default:
       if (mnuWorkflowItem(e.item)) break;
@@ -134,10 +159,11 @@ function UpdatemainSearch(what) { HideGeneralWindow(); __doPostBack('', what == 
 function OpenVersionNotes() { if (document.readyState == 'loading') document.addEventListener('DOMContentLoaded', OpenVersionNotes); else mnuOpen('VersionNote.aspx', 'Version notes'); }
 // the search options saved (Options.aspx): the popup closes, the search box reads them on its next search
 function updateSearchOptions() { HideGeneralWindow(); }
-function CloseSharedWindow() { HideGeneralWindow(); }
-function CloseRequestWindow() { HideGeneralWindow(); }
-function CloseSignRequestWindow() { HideGeneralWindow(); }
-function closePublicLink() { HideGeneralWindow(); }
+// a link saved from the link lists shows there (mnuLinks); a public link made shows in its grid row (its TOKENID)
+function CloseSharedWindow() { if (/^MWSL-/.test(mnuTreeID())) mnuLinks(); else HideGeneralWindow(); }
+function CloseRequestWindow() { CloseSharedWindow(); }
+function CloseSignRequestWindow() { CloseSharedWindow(); }
+function closePublicLink() { RefreshGrid(); }
 function ShowSaveSearch() { mnuOpen('SaveSearch.aspx', 'Save search'); }
 
 // The grid row's "Workflow" submenu (Main's GenerateWorkMenu): built by the server for the right-clicked document
