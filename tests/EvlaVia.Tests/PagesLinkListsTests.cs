@@ -38,6 +38,19 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void ARequestLinkIsListedAndExpired()
+        {
+            string main = LoginToExplorer();
+            const string page = "createreqlink.aspx?MODE=N&LOC=FD00000001";
+            string form = Get(page), token = Regex.Match(form, "id=\"hdnTokenID\" name=\"hdnTokenID\" value=\"([0-9A-F]{32})\"").Groups[1].Value;
+            Post(page, form, "__EVENTARGUMENT", "SHARE##", "txtTitle", "Leases 38", "txtSubject", "Your leases", "tknEmail", "someone@example.org");
+            string list = Post("Main.aspx", main, "__EVENTARGUMENT", "FillGrid##", "TreeMain", "MWSL-RL|MWSL|MW");
+            Assert.Matches("(?s)<tr[^>]*data-key=\"" + token + "\"[^>]*>(?:(?!</tr>).)*someone@example.org", list);
+            Assert.Equal("T", PageMethod("Delete_ExpireSharedLink", "{\"TokenID\":\"" + token + "\",\"Mode\":\"E\",\"LinkType\":\"RL\"}"));
+            Assert.Contains("data-key=\"" + token + "\"", Post("Main.aspx", list, "__EVENTARGUMENT", "FILLREQUESTLINK##E", "TreeMain", "MWSL-RL|MWSL|MW"));
+        }
+
+        [Fact]
         public void ASignatureRequestIsListedSummedUpAndCancelledIntoTheHistory()
         {
             Sql("EXEC SIGNREQUEST_CREATENEWSIGNREQUEST @TOKENID = 'SIGNTOKEN0000000000000000000038', @USERID = 'UR0001', @REQPSWD = 0, @PASSWORD = NULL, @EXPIRY = 0, @EXPIRYDATE = NULL" +
