@@ -31,6 +31,7 @@ function mnuLinks(flip) {
   __doPostBack('', { SL: 'FILLSHARELINK##' + v, RL: 'FILLREQUESTLINK##' + v, SR: 'FILLSIGNREQUEST##' + v + document.getElementById('cmbSR').value }[lt] || 'FillGrid##');
 }
 document.addEventListener('click', function (x) { if (/^btnShowHide(Link|SR)$/.test(x.target.id)) { x.preventDefault(); mnuLinks(true); } });
+document.addEventListener('change', function (x) { if (x.target.id == 'cmbSR') mnuLinks(); });
 function mnuNeed(id, what) { if (!id) alert('Select ' + (what || 'a folder or file') + ' first.'); return !!id; }
 
 // ToolbarMain (ClientSideEvents ItemClick), ContextMenuMainGrid (a grid row) and ContextMenuEmptyGrid (the tree's folder)
