@@ -317,7 +317,9 @@ namespace EvlaVia
 
                 //---------------------------------
                 //IMPLMENT VERSIONING HERE FOR SIGNED DOCUMENT.
-                if (Viewer == ViewerType.PDF && Path.GetExtension(FILENAME).ToUpper(Common.getculture()) == ".PDF")
+                // (a signature request's file is checked out by no one and its check-in is held back while the request
+                // stands: its signed copy is stored as a new version, as a converted document's is)
+                if (Viewer == ViewerType.PDF && Path.GetExtension(FILENAME).ToUpper(Common.getculture()) == ".PDF" && !Common.IsSignRequest(FileFolderID))
                 {
                     using (ClsCheckInOut ObjCheckInOut = new ClsCheckInOut())
                     {
