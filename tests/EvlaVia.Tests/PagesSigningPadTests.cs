@@ -21,15 +21,31 @@ namespace EvlaVia.Tests
             return Regex.Unescape(Regex.Match(answer, "^\\{\"d\":\"?(.*?)\"?\\}$").Groups[1].Value);
         }
 
-        [Fact]
-        public void ASignerOpensADocumentOnThePadAndTheSigningStopsWithoutACertificateTheCodeCanOpen()
+        /// <summary>A certificate for the user as the Server Manager issues it (DVCERTS/openssl.exe), as CERTIFICATES keeps
+        /// it: its .pfx under the password the signing opens it with.</summary>
+        void Certificate(string userid)
         {
-            // a request for one recipient with a signature field on the document's first page
+            string dir = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.Guid.NewGuid().ToString("N")), root = System.AppDomain.CurrentDomain.BaseDirectory;
+            while (!System.IO.File.Exists(System.IO.Path.Combine(root, "scripts", "website.sh"))) root = System.IO.Path.GetDirectoryName(root.TrimEnd('/'));
+            System.IO.Directory.CreateDirectory(dir);
+            foreach (string args in new[] { "req -x509 -newkey rsa:2048 -nodes -days 2 -subj /CN=Administrator -keyout eu.key -out eu.crt",
+                "pkcs12 -export -in eu.crt -inkey eu.key -name Administrator -password pass:ybD7mChlx423 -out eu.pfx" })
+                System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo("sh", "\"" + System.IO.Path.Combine(root, "014_ServerApplication", "src", "DVCERTS", "openssl.exe") + "\" " + args)
+                    { WorkingDirectory = dir, UseShellExecute = false, RedirectStandardError = true }).WaitForExit();
+            Sql("INSERT INTO CERTIFICATES (CRID, USERID, CRTNO, PFXFILE, EXPIRY, COMMONNAME, STATUS) VALUES ('CR00000941', '" + userid + "', '1', 0x" +
+                System.BitConverter.ToString(System.IO.File.ReadAllBytes(System.IO.Path.Combine(dir, "eu.pfx"))).Replace("-", "") + ", DATEADD(DAY, 2, GETDATE()), 'Administrator', 0)");
+        }
+
+        [Fact]
+        public void ASignerSignsADocumentOnThePadAndTheSenderFindsTheSignedCopyAsItsNewVersion()
+        {
+            // a PDF, and a request for one recipient with a signature field on its first page
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000941', 'offer.pdf', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 310, 1, 1, 0x255044462D312E340A312030206F626A0A3C3C2F547970652F436174616C6F672F50616765732032203020523E3E0A656E646F626A0A322030206F626A0A3C3C2F547970652F50616765732F4B6964735B33203020525D2F436F756E7420313E3E0A656E646F626A0A332030206F626A0A3C3C2F547970652F506167652F506172656E742032203020522F4D65646961426F785B30203020363132203739325D3E3E0A656E646F626A0A787265660A3020340A303030303030303030302036353533352066200A30303030303030303039203030303030206E200A30303030303030303534203030303030206E200A30303030303030313035203030303030206E200A747261696C65720A3C3C2F53697A6520342F526F6F742031203020523E3E0A7374617274787265660A3137300A2525454F460A, 'N')");
             Sql("EXEC SIGNREQUEST_CREATENEWSIGNREQUEST @TOKENID = 'PADTOKEN000000000000000000000001', @USERID = 'UR0001', @REQPSWD = 0, @PASSWORD = NULL, @EXPIRY = 0, @EXPIRYDATE = NULL," +
                 " @NOTIFY = '', @MESSAGE = '', @CREATEDDATE = NULL, @STATUS = 0, @RECIPIENT_SUBTOKENID = 'PADSUB00000000000000000000000001', @RECIPIENT_ORDER = '0'," +
-                " @RECIPIENT_EMAIL = N'erin@example.org', @RECIPIENT_NAME = N'Erin Signer', @RECIPIENT_STATUS = '1', @FILEINFO_FILEID = 'FL00000001', @FILENAME_PATH = N'offer.txt'," +
+                " @RECIPIENT_EMAIL = N'erin@example.org', @RECIPIENT_NAME = N'Erin Signer', @RECIPIENT_STATUS = '1', @FILEINFO_FILEID = 'FL00000941', @FILENAME_PATH = N'offer.pdf'," +
                 " @SIGNINFO_FIELDTYPE = N'Sign', @SIGNINFO_SIGNLOCATION = N'100,700', @SIGNINFO_SIGNSIZE = N'120,40', @SIGNINFO_SUBTOKENID = N'PADSUB00000000000000000000000001'," +
-                " @SIGNINFO_FILEIDS = N'FL00000001', @SIGNINFO_PAGENUM = N'1'");
+                " @SIGNINFO_FILEIDS = N'FL00000941', @SIGNINFO_PAGENUM = N'1'");
             const string token = "PADTOKEN000000000000000000000001", sub = "PADSUB00000000000000000000000001";
             // the pad stands where the signer's page loads it, and fills its name boxes from the recipient
             Assert.Contains("WebForm1.aspx/", http.GetStringAsync(site.Url + "SignRequest/Sign.html?tokenid=" + token + "&subtokenid=" + sub).Result);
@@ -37,14 +53,18 @@ namespace EvlaVia.Tests
             Assert.Equal("ES", Call("SignRequest/WebForm1.aspx/GetUserData", "{\"val\":\"INITIALS\",\"subtokenid\":\"" + sub + "\"}"));
 
             string png = "data:image/png;base64,iVBORw0KGgoAAAANSUhEUgAAAAEAAAABCAYAAAAfFcSJAAAADUlEQVR42mNk+M9QDwADhgGAWjR9awAAAABJRU5ErkJggg==";
-            // opening the document is noted; "Finish" signs it with the drawn signature and the sender's certificate,
-            // which the code opens with its placeholder password: with none it can open, the recipient stays unsigned
-            Assert.Equal("1", Call("SignRequest/WebForm1.aspx/AddSignReqEvent", "{\"tokenid\":\"" + token + "\",\"subtokenid\":\"" + sub + "\",\"fileid\":\"FL00000001\",\"device\":\"Mozilla\"}"));
-            Assert.Equal("Viewed", Sql("SELECT ACTIVITY FROM SIGNREQUEST_HISTORY WHERE TOKENID = '" + token + "' AND FILEID = 'FL00000001'"));
-            Assert.Equal("false\u2660-1", Call("SignRequest/WebForm1.aspx/ExecuteSignature", "{\"SID\":\"|f0,100,700,120,40,1,Sign,0,\",\"images\":\"|" + png +
-                "\",\"fid\":\"FL00000001\",\"subtokenid\":\"" + sub + "\",\"tokenid\":\"" + token + "\",\"device\":\"Mozilla\"}"));
-            Assert.Equal("1", Sql("SELECT STATUS FROM SIGNREQUEST_RECIPIENTS WHERE SUBTOKENID = '" + sub + "'").ToString());
-            Assert.Equal("0", Sql("SELECT STATUS FROM SIGNREQUEST_MASTER WHERE TOKENID = '" + token + "'").ToString());
+            // opening the document is noted; "Finish" signs it with the drawn signature and the sender's certificate
+            Assert.Equal("1", Call("SignRequest/WebForm1.aspx/AddSignReqEvent", "{\"tokenid\":\"" + token + "\",\"subtokenid\":\"" + sub + "\",\"fileid\":\"FL00000941\",\"device\":\"Mozilla\"}"));
+            Assert.Equal("Viewed", Sql("SELECT ACTIVITY FROM SIGNREQUEST_HISTORY WHERE TOKENID = '" + token + "' AND FILEID = 'FL00000941'"));
+            Certificate("UR0001");
+            Assert.Equal("true\u2660-1", Call("SignRequest/WebForm1.aspx/ExecuteSignature", "{\"SID\":\"|f0,100,700,120,40,1,Sign,0,\",\"images\":\"|" + png +
+                "\",\"fid\":\"FL00000941\",\"subtokenid\":\"" + sub + "\",\"tokenid\":\"" + token + "\",\"device\":\"Mozilla\"}"));
+            Assert.Equal("3", Sql("SELECT STATUS FROM SIGNREQUEST_RECIPIENTS WHERE SUBTOKENID = '" + sub + "'").ToString());
+            Assert.Equal("2", Sql("SELECT STATUS FROM SIGNREQUEST_MASTER WHERE TOKENID = '" + token + "'").ToString());
+            // the signed copy is the file's new version (the sender's explorer shows version 2), the unsigned one kept
+            Assert.Equal("2", Sql("SELECT VERSIONS FROM CONTAINER WHERE FILEID = 'FL00000941'").ToString());
+            Assert.Equal("310", Sql("SELECT DATALENGTH(DOCUMENT) FROM FILEVERSION WHERE FILEID = 'FL0000094100001'").ToString());
+            Assert.NotEqual("310", Sql("SELECT DATALENGTH(DOCUMENT) FROM CONTAINER WHERE FILEID = 'FL00000941'").ToString());
         }
 
         /// <summary>The authenticator app's code for the secret (RFC 6238: 30-second steps, six digits).</summary>
