@@ -10,6 +10,8 @@
 function HideProcessWindow() { }
 function ShowProcessWindow() { }
 function OnCloseClick() { if (window.opener) window.close(); }
+// Change password opens Change_Password in GeneralWindowChangePWd, which its success closes (ClosePassword)
+function ClosePassword(r) { GeneralWindowChangePWd.Hide(); }
 function DeleteShare() {
   var row = document.querySelector('#gvShare tr.dxgvFocusedRow');
   if (row && confirm('Delete?')) __doPostBack('', 'DELETESHARE##' + row.getAttribute('data-key') + '##');
@@ -37,7 +39,7 @@ function DeleteShare() {
       <dx:ASPxLabel ID="lblTitleAuthentication" runat="server" Text="Authentication" /> <dx:ASPxLabel ID="lblAuthenticationVal" runat="server" /><br />
       <dx:ASPxLabel ID="lblUserTitle" runat="server" Text="User" /> <dx:ASPxLabel ID="lblUserVal" runat="server" /><br />
       <dx:ASPxLabel ID="lblPassword" runat="server" Text="Password" /> <dx:ASPxTextBox ID="txtPassword" runat="server" Password="true" ReadOnly="true" />
-      <dx:ASPxButton ID="btnChangePassword" runat="server" Text="Change password" AutoPostBack="false" ClientSideEvents-Click="function(){window.open('Change_Password.aspx', 'ChangePassword');}" /><br />
+      <dx:ASPxButton ID="btnChangePassword" runat="server" Text="Change password" AutoPostBack="false" ClientSideEvents-Click="function(){GeneralWindowChangePWd.SetContentUrl('Change_Password.aspx'); GeneralWindowChangePWd.Show();}" /><br />
       <dx:ASPxLabel ID="lbl2FACaption" runat="server" Text="Two-factor authentication" /> <dx:ASPxLabel ID="lbl2FA_Status" runat="server" />
       <dx:ASPxButton ID="btn2FA_Manage" runat="server" Text="Manage" AutoPostBack="false" ClientSideEvents-Click="function(){window.open('TwoFAAuthApp.aspx', 'TwoFA');}" /><br />
       <dx:ASPxLabel ID="lblFullName" runat="server" Text="Full name" /> <dx:ASPxTextBox ID="txtFullName" runat="server" /><br />
@@ -73,7 +75,7 @@ function DeleteShare() {
   <asp:HiddenField ID="hdnopentaskinnewpage" runat="server" />
   <asp:HiddenField ID="hdnshowdocviewer" runat="server" />
   <asp:HiddenField ID="hdnshowprofile" runat="server" />
-  <dx:ASPxPopupControl ID="GeneralWindowChangePWd" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl3" runat="server" /></dx:ASPxPopupControl>
+  <dx:ASPxPopupControl ID="GeneralWindowChangePWd" runat="server" HeaderText="Change password" Width="500" Height="320"><dx:PopupControlContentControl ID="PopupControlContentControl3" runat="server" /></dx:ASPxPopupControl>
   <dx:ASPxPopupControl ID="WinMessage" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl9" runat="server" /></dx:ASPxPopupControl>
 </form>
 </body>

@@ -550,7 +550,8 @@ namespace DevExpress.Web
     public class ASPxButton : ASPxWebControl, IPostBackEventHandler, IButtonControl
     {
         public ASPxButton() : base(HtmlTextWriterTag.Input) { }
-        public string Text { get; set; }
+        // kept across post-backs (view state), as DevExpress keeps a caption the code set
+        public string Text { get { return (string)ViewState["Text"]; } set { ViewState["Text"] = value; } }
         public bool AutoPostBack { get; set; } = true;
         public bool Checked { get; set; }
         public string GroupName { get; set; }
