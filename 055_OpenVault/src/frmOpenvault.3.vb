@@ -296,7 +296,8 @@ Partial Public Class frmOpenvault
                             End If
                         End If
                         btnUp.Enabled = True
-                    ElseIf regPath = "" Then
+                    Else
+                        ' A stored location that falls back to the root (empty, unknown or not listed) shows the root.
                         FillDrawer()
                     End If
                 End If

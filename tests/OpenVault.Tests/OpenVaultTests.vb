@@ -58,6 +58,15 @@ Public Class OpenVaultTests
         f.Dispose()
     End Sub
 
+    ' The stored last location (setup's "MelraNex") is not a folder of this vault: the dialog opens at the root, filled.
+    <Fact>
+    Public Sub OpensAtTheRootWhenTheStoredLocationIsNoFolder()
+        Registry.CurrentUser.CreateSubKey("Software\Melranex\DVSB").SetValue("OpenVault", "MelraNex")
+        Dim f As frmOpenvault = Open("QSEARCH")
+        Assert.Equal({"Cabinet"}, Items(f))
+        f.Dispose()
+    End Sub
+
     <Fact>
     Public Sub PicksFilesAndRefusesAFolderWhereFilesAreAsked()
         Dim f As frmOpenvault = Open("ONLYFILES")
