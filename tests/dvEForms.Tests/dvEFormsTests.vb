@@ -83,6 +83,20 @@ Public Class dvEFormsTests
         Assert.Equal("TEXTBOX", back.dtChild.Rows(0)("TYPE").ToString)
     End Sub
 
+    ' A dropped field is listed under its section, as the grid's detail rows.
+    <Fact>
+    Public Sub ListsADroppedFieldUnderItsSection()
+        Dim ctl As Designer = Open(Designer.FormOpenMode.NewForm)
+        Dim label As NavBarItem = CType(GetType(Designer).GetProperty("nbiLabel", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(ctl), NavBarItem)
+        Using d As New Dialogs(New Dictionary(Of String, String()) From {{"frmItems", {"txtFieldName", "Reason", "SimpleButton1"}}})
+            Handler(ctl, "GridControl2_DragDrop", New DragEventArgs(New DataObject(label), 0, 0, 0, DragDropEffects.Move, DragDropEffects.Move))
+        End Using
+        Dim grid As Control = ctl.Controls.Find("GridControl2", True)(0)
+        Dim rows As DataGridViewRowCollection = grid.Controls.OfType(Of DevExpress.XtraGrid.GridControl).Single.Controls.OfType(Of DataGridView).Single.Rows
+        Assert.Equal({"Reason"}, rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("colNAME").FormattedValue.ToString).ToArray)
+        ctl.FindForm().Close()
+    End Sub
+
     ' Step 1's Next takes the user to the form's fields page.
     <Fact>
     Public Sub FirstStepsNextOpensTheFieldsPage()

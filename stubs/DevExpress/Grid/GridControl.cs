@@ -4,6 +4,7 @@ using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
+using System.Linq;
 using System.Windows.Forms;
 using DevExpress.XtraGrid.Views.Base;
 using DevExpress.XtraGrid.Views.Grid;
@@ -80,6 +81,24 @@ namespace DevExpress.XtraGrid
         {
             if (lockCount > 0 || mainView == null) return;
             mainView.Bind(ListBindingHelper.GetList(dataSource, dataMember) as IList);
+        }
+        // master-detail, plainly: one grid under the master rows, its view the level's, listing the detail rows of the expanded master rows
+        GridControl detail; readonly HashSet<System.Data.DataRow> expanded = new HashSet<System.Data.DataRow>();
+        internal int DetailGridHeight => detail?.Height ?? 0;
+        internal void ShowDetail(BaseView view, System.Data.DataRelation rel, System.Data.DataRow row)
+        {
+            if (detail == null)
+            {
+                detail = new GridControl { Dock = DockStyle.Bottom }; Controls.Add(detail);
+                var d = detail.Dgv; // its height follows its rows
+                void Fit() => detail.Height = d.Rows.Cast<DataGridViewRow>().Sum(r => r.Height) + (d.ColumnHeadersVisible ? d.ColumnHeadersHeight : 0) + 2;
+                d.RowHeightChanged += (s, e) => Fit(); d.RowsAdded += (s, e) => Fit(); d.RowsRemoved += (s, e) => Fit(); d.DataBindingComplete += (s, e) => Fit();
+            }
+            if (detail.MainViewCore != view) detail.MainView = view;
+            expanded.RemoveWhere(r => r.Table != rel.ParentTable || r.RowState == System.Data.DataRowState.Deleted || r.RowState == System.Data.DataRowState.Detached);
+            expanded.Add(row);
+            string Key(System.Data.DataRow r) => string.Join(" AND ", rel.ChildColumns.Select((c, i) => "[" + c.ColumnName + "] = '" + Convert.ToString(r[rel.ParentColumns[i]]).Replace("'", "''") + "'"));
+            detail.DataSource = new System.Data.DataView(rel.ChildTable) { RowFilter = string.Join(" OR ", expanded.Select(r => "(" + Key(r) + ")")) };
         }
         protected override void OnVisibleChanged(EventArgs e) { base.OnVisibleChanged(e); if (Visible && lockCount == 0 && mainView is ColumnView cv && mainView.hooked) cv.ApplyOptions(Dgv); }
         protected override void Dispose(bool disposing) { if (disposing) Dgv.Dispose(); base.Dispose(disposing); }

@@ -331,7 +331,13 @@ namespace DevExpress.XtraGrid.Views.Grid
         }
         public void BestFitColumns() { if (GridControl?.MainViewCore == this) Dgv.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.AllCells); }
         public void BestFitColumns(bool b) => BestFitColumns();
-        public void ExpandMasterRow(int h) { }
+        // a master row's detail: the level whose relation the row's table has; its view shows the rows of every expanded master row
+        public void ExpandMasterRow(int h)
+        {
+            if (!(GetRow(h) is System.Data.DataRowView r) || GridControl == null) return;
+            foreach (GridLevelNode n in GridControl.LevelTree.Nodes)
+                if (n.LevelTemplate is ColumnView v && n.RelationName != null && r.Row.Table.ChildRelations.Contains(n.RelationName)) { GridControl.ShowDetail(v, r.Row.Table.ChildRelations[n.RelationName], r.Row); return; }
+        }
         public void CollapseAllDetails() { }
         public void SetMasterRowExpandedEx(int h, int relationIndex, bool expanded) { }
         public BaseView GetDetailView(int h, int relationIndex) => null;
@@ -368,6 +374,7 @@ namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
             var d = View.GridControl?.Dgv; if (d == null) return viewRect.Height;
             int h = d.ColumnHeadersVisible ? d.ColumnHeadersHeight : 0;
             foreach (DataGridViewRow r in d.Rows) h += r.Height;
+            if (View.GridControl.MainViewCore == View) h += View.GridControl.DetailGridHeight;
             return Math.Min(h + 2, viewRect.Height);
         }
         public GridColumnInfoArgs ColumnsInfo(GridColumn column)
