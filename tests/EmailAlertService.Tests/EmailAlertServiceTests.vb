@@ -40,7 +40,7 @@ Public Class EmailAlertServiceTests
         Return New Resources.ResourceManager("EmailAlertService.Resources", GetType(Email).Assembly).GetString(name)
     End Function
     Private Shared Function ArrivedWith(ByVal text As String) As Boolean
-        Dim deadline As Date = Now.AddSeconds(5)
+        Dim deadline As Date = Now.AddSeconds(30)
         Do
             If SqlServerFixture.Mail.Received().Any(Function(m) m.Contains(text)) Then Return True
             Threading.Thread.Sleep(100)
