@@ -70,6 +70,21 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void AFieldAddedInTheDesignerIsSavedWithTheForm()
+        {
+            Login("ADMIN");
+            HttpResponseMessage made = Send("eForms/eFormHome.aspx", Get("eForms/eFormHome.aspx"), "__EVENTARGUMENT", "NAMEDESC\u2660Trip form\u2660Trips", Cat, "-1");
+            string designer = "eForms/" + made.Headers.Location.OriginalString.Substring(made.Headers.Location.OriginalString.IndexOf("WebForm2.aspx"));
+            string page = Get(designer);
+            // the designer's Save as its script posts it: types, captions, ids, values, names, texts, the form's markup, name, description
+            string field = "<p><label>Destination</label> <input type=\"text\" data-control=\"Textbox\" id=\"idFormField_1\" name=\"idFormField_1\" data-header=\"Destination\"></p>";
+            string saved = Post(designer, page, "__EVENTARGUMENT", string.Join("\u2660\u2660", "Controls", "Textbox", "Destination", "idFormField_1", "", "idFormField_1", "", field, Field(page, "hdnInfo").Split('\u2660')[0], "Trips"));
+            Assert.Contains("DisplaySuccessMessage('true')", saved);
+            Assert.Contains("Destination", (string)Sql("SELECT FORMDATA FROM WEBEFORM_MASTER WHERE NAME = 'Trip form'"));
+            Assert.Contains("data-header=\"Destination\"", WebUtility.HtmlDecode(Get(designer)));
+        }
+
+        [Fact]
         public void ATakenFormNameIsRefusedInAScriptThatRuns()
         {
             Login("ADMIN");
@@ -91,6 +106,9 @@ namespace EvlaVia.Tests
             Assert.Contains("<option selected=\"selected\" value=\"" + id + "\">Harbour</option>", themes);
             Assert.Contains("Theme with same name already exists.", Post("eForms/Themes.aspx", themes, "__EVENTARGUMENT", "SAVETHEME\u2666\u2666harbour\u2666p { }"));
             Assert.Equal(1, (int)Sql("SELECT COUNT(*) FROM WEBEFORM_THEMES WHERE THEMENAME LIKE 'harbour'"));
+            // the theme chosen deleted, with its message
+            Assert.Contains("DisplayMessages('Deleted successfully')", Post("eForms/Themes.aspx", themes, "__EVENTARGUMENT", "DELETETHEME", "ctl00$ContentPlaceHolder1$idThemesList", id));
+            Assert.Equal(0, (int)Sql("SELECT COUNT(*) FROM WEBEFORM_THEMES WHERE THEMEID = '" + id + "'"));
         }
 
         [Fact]

@@ -1,6 +1,6 @@
 <%@ Page Language="C#" MasterPageFile="eFormMain1.Master" AutoEventWireup="true" Inherits="EvlaVia.eForms.ReportDesigner" %>
 <%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
-<%-- An e-form report's design: name, description, columns (grdReportColumns), filters (idGridAutoFilter). Needs the WEBEFORM_* procedures, absent from the database scripts. --%>
+<%-- An e-form report's design: name, description (Save posts "GENERALDATA"), columns (grdReportColumns), filters (idGridAutoFilter). --%>
 <asp:Content ID="Content1" ContentPlaceHolderID="head" runat="server"></asp:Content>
 <asp:Content ID="Content2" ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
   <asp:Localize ID="Localize1" runat="server" />
@@ -10,9 +10,15 @@
   <asp:Localize ID="Localize8" runat="server" />
   <asp:Localize ID="Localize7" runat="server" />
   <asp:Localize ID="Localize11" runat="server" />
-  <input type="text" id="idGenRpt_Name" runat="server" />
+  <p>Report name <input type="text" id="idGenRpt_Name" runat="server" /></p>
   <asp:Localize ID="Localize12" runat="server" />
-  <textarea id="idGenRptDesc" runat="server"></textarea>
+  <p>Description <textarea id="idGenRptDesc" runat="server"></textarea></p>
+  <p><input type="button" id="btnSaveGeneral" value="Save" onclick="__doPostBack('', 'GENERALDATA')" /></p>
+  <p id="idMessage" class="message"></p>
+  <script type="text/javascript">
+    function showValidationMessage(m) { document.getElementById('idMessage').textContent = m; }
+    function DisplaySuccessMessage(tab) { showValidationMessage('The report is saved.'); }
+  </script>
   <asp:UpdatePanel ID="idGenPanel_Save" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <asp:Localize ID="Localize23" runat="server" />
   <asp:Localize ID="Localize24" runat="server" />

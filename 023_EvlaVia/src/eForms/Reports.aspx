@@ -4,19 +4,18 @@
 <asp:Content ID="Content1" ContentPlaceHolderID="head" runat="server"></asp:Content>
 <asp:Content ID="Content2" ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
   <asp:UpdatePanel ID="idReport_UpdPanel" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-  <select id="cmbForms" runat="server"></select>
+  <p>Reports of <select id="cmbForms" runat="server"></select></p>
   <dx:ASPxGridView ID="idGrid_Report" runat="server" KeyFieldName="REPORTID" OnDataBinding="idGrid_Report_DataBinding">
     <Columns><dx:GridViewDataTextColumn FieldName="REPORTNAME" Caption="Report" /><dx:GridViewDataTextColumn FieldName="EFORMNAME" Caption="Form" /><dx:GridViewDataTextColumn FieldName="DETAILS" Caption="Description" /></Columns>
   </dx:ASPxGridView>
   <asp:UpdatePanel ID="idNewReport_Container" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-  <select id="idFormName" runat="server"></select>
   <asp:Localize ID="lcsubmit" runat="server" />
   <asp:Localize ID="lcCancel" runat="server" />
   <asp:UpdatePanel ID="upPnlShareCode" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <div id="divQRCode" runat="server"></div>
   <%-- plainest client script: the form chosen above lists its reports; a new report (the form chosen in idFormName,
        name, description); each row's actions, posted as the code-behind reads them --%>
-  <p>Report <input type="text" id="txtReportName" /> Description <input type="text" id="txtReportDesc" />
+  <p>Form <select id="idFormName" runat="server"></select> Report <input type="text" id="txtReportName" /> Description <input type="text" id="txtReportDesc" />
     <input type="button" id="btnNewReport" value="New report" onclick="NewReport()" /></p>
   <p id="idMessage" class="message"></p>
   <script type="text/javascript">

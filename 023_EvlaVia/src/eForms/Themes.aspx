@@ -5,7 +5,7 @@
 <asp:Content ID="Content2" ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
   <asp:Localize ID="Localize1" runat="server" />
   <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-  <select id="idThemesList" runat="server"></select>
+  <p>Theme <select id="idThemesList" runat="server"></select></p>
   <%-- plainest client script: a theme's name and its style (THEMEDATA, as text) saved new ("Create New.." chosen) or
        over the theme chosen, copied or deleted, posted as the code-behind reads them --%>
   <p>Name <input type="text" id="idThemeName" /></p>

@@ -1,6 +1,8 @@
 <%@ Page Language="C#" MasterPageFile="eFormMain1.Master" AutoEventWireup="true" Inherits="e_Forms.WebForm2" %>
 <%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
-<%-- The e-form designer's layout (its texts and the themes list); its designing is client script, which is not in the files. --%>
+<%-- The e-form designer's layout (its texts and the themes list). Plainest client script: a field (its caption) added
+     to the form, and Save posting "Controls" (types, captions, ids, values, names, texts, the form's markup, name,
+     description) as the code-behind reads it. --%>
 <asp:Content ID="Content1" ContentPlaceHolderID="head" runat="server"></asp:Content>
 <asp:Content ID="Content2" ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
   <asp:Localize ID="Localize106" runat="server" />
@@ -8,6 +10,28 @@
   <asp:Localize ID="Localize130" runat="server" />
   <asp:UpdatePanel ID="idDesnFtPanel" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <div id="idDragDropMain" runat="server"></div>
+  <p>Field caption <input type="text" id="txtFieldCaption" /> <input type="button" id="btnAddField" value="Add field" onclick="AddField()" />
+    Theme <select id="idThemesList" runat="server"></select> <input type="button" id="btnSaveForm" value="Save" onclick="SaveForm()" /></p>
+  <p id="idMessage" class="message"></p>
+  <%-- the form's name and description as the first load read them (formInfo), kept across the post-backs --%>
+  <input type="hidden" id="hdnInfo" name="hdnInfo" value="<%: formInfo != "" ? formInfo.Trim('\'').Replace("\\'", "'") : Request.Form["hdnInfo"] %>" />
+  <script type="text/javascript">
+    function fields() { return document.querySelectorAll('#<%= idDragDropMain.ClientID %> [data-control]'); }
+    function AddField() {
+      var c = document.getElementById('txtFieldCaption').value; if (c == '') return;
+      var p = document.createElement('p'), n = 'idFormField_' + (fields().length + 1);
+      p.innerHTML = '<label></label> <input type="text" data-control="Textbox" />';
+      p.firstChild.textContent = c; p.lastChild.id = n; p.lastChild.name = n; p.lastChild.setAttribute('data-header', c);
+      document.getElementById('<%= idDragDropMain.ClientID %>').appendChild(p);
+    }
+    function SaveForm() {
+      var l = [[], [], [], [], [], []], info = document.getElementById('hdnInfo').value.split('\u2660');
+      fields().forEach(function (f) { [f.getAttribute('data-control'), f.getAttribute('data-header'), f.id, '', f.name, ''].forEach(function (v, i) { l[i].push(v); }); });
+      __doPostBack('', 'Controls\u2660\u2660' + l.map(function (a) { return a.join('\u2665'); }).join('\u2660\u2660') + '\u2660\u2660' +
+        document.getElementById('<%= idDragDropMain.ClientID %>').innerHTML + '\u2660\u2660' + info[0] + '\u2660\u2660' + info[1]);
+    }
+    function DisplaySuccessMessage(ok) { document.getElementById('idMessage').textContent = ok == 'true' ? 'The e-form is saved.' : 'The e-form is not saved.'; }
+  </script>
   <asp:Localize ID="Localize1" runat="server" />
   <asp:Localize ID="Localize2" runat="server" />
   <asp:Localize ID="Localize3" runat="server" />
@@ -108,7 +132,6 @@
   <asp:Localize ID="Localize75" runat="server" />
   <asp:Localize ID="Localize76" runat="server" />
   <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-  <select id="idThemesList" runat="server"></select>
   <asp:Localize ID="Localize211" runat="server" />
   <asp:Localize ID="Localize212" runat="server" />
   <asp:Localize ID="Localize213" runat="server" />

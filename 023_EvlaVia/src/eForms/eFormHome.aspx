@@ -1,8 +1,8 @@
 <%@ Page Language="C#" MasterPageFile="eFormMain1.Master" AutoEventWireup="true" Inherits="e_Forms.eFormHome" %>
 <%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
 <%-- The e-forms (eFormHome, WEBEFORM_GETEFORMLIST): post-backs "Edit##<id>", "Share##<id>" (the public link, QR and
-     embed codes), "Duplicate##", "Delete##", categories; its redirects to Designer, Forms, Submission and Analytics
-     name pages that exist nowhere (kept as written). --%>
+     embed codes), "Duplicate##", "Delete##", categories; Edit and a new form open the designer (WebForm2), Duplicate and
+     Delete return to this list; Submission and Analytics name pages that exist nowhere (kept as written). --%>
 <asp:Content ID="Content1" ContentPlaceHolderID="head" runat="server"></asp:Content>
 <asp:Content ID="Content2" ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
   <asp:UpdatePanel ID="idNewForm_UpdPanel" runat="server" UpdateMode="Conditional"><ContentTemplate>
@@ -11,7 +11,7 @@
     </dx:ASPxGridView>
   </ContentTemplate></asp:UpdatePanel>
   <asp:UpdatePanel ID="idNewForm_Container" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-  <asp:UpdatePanel ID="idCatPanel" runat="server" UpdateMode="Conditional"><ContentTemplate><select id="idCat_DropDown" runat="server"></select></ContentTemplate></asp:UpdatePanel>
+  <asp:UpdatePanel ID="idCatPanel" runat="server" UpdateMode="Conditional"><ContentTemplate>Category of a new form <select id="idCat_DropDown" runat="server"></select></ContentTemplate></asp:UpdatePanel>
   <asp:Localize ID="lcsubmit" runat="server" Text="Save" /> <asp:Localize ID="lcCancel" runat="server" Text="Cancel" />
   <asp:UpdatePanel ID="upPnlShareCode" runat="server" UpdateMode="Conditional"><ContentTemplate>
     <a href="<%= PublicLink %>"><%= PublicLink %></a>

@@ -103,6 +103,7 @@ namespace EvlaVia.eForms
                         ObjclsSQLDBOperation.storeProcedureNonQuery("WEBEFORM_THEMES", arlEffectiveColumnNames, arlEffectiveValues);
 
                         FillThemes();
+                        ScriptManager.RegisterStartupScript(this, typeof(Page), "Alert", "DisplayMessages('Deleted successfully');$('#idDelThemes,#idDupThemes').removeClass('show').addClass('hide');", true);
                         UpdatePanel1.Update();
 
                     }
