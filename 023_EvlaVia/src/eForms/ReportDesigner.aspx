@@ -18,13 +18,23 @@
   <script type="text/javascript">
     function showValidationMessage(m) { document.getElementById('idMessage').textContent = m; }
     function DisplaySuccessMessage(tab) { showValidationMessage('The report is saved.'); }
+    // on opening, the form's fields (its markup, FormControls) are posted as "Controls" to list the report's columns
+    window.addEventListener('load', function () {
+      var l = [[], [], [], [], []];
+      document.getElementById('idFormControls').content.querySelectorAll('[data-control]').forEach(function (f) {
+        [f.getAttribute('data-control'), f.getAttribute('data-header'), f.id, '', f.name].forEach(function (v, i) { l[i].push(v); });
+      });
+      if (l[0].length) __doPostBack('', 'Controls\u2660\u2660' + l.map(function (a) { return a.join(','); }).join('\u2660\u2660') + '\u2660\u2660');
+    });
   </script>
+  <template id="idFormControls"><%= FormControls %></template>
   <asp:UpdatePanel ID="idGenPanel_Save" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <asp:Localize ID="Localize23" runat="server" />
   <asp:Localize ID="Localize24" runat="server" />
   <asp:Localize ID="Localize5" runat="server" />
   <asp:Localize ID="Localize6" runat="server" />
   <asp:UpdatePanel ID="pnlgrdReport" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <p>Columns</p>
   <dx:ASPxGridView ID="grdReportColumns" runat="server" OnDataBinding="grdReportColumns_DataBinding" />
   <asp:Localize ID="Localize9" runat="server" />
   <asp:Localize ID="Localize10" runat="server" />
@@ -33,6 +43,7 @@
   <div id="idRulesDIV" runat="server"></div>
   <div id="idCustomFilter" runat="server"></div>
   <asp:UpdatePanel ID="pnlAutoFilters" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+  <p>Filters</p>
   <dx:ASPxGridView ID="idGridAutoFilter" runat="server" OnDataBinding="idGridAutoFilter_DataBinding" OnHtmlRowCreated="idGridAutoFilter_HtmlRowCreated" />
   <asp:UpdatePanel ID="idUpFieldsRules" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <asp:Localize ID="Localize180" runat="server" />
