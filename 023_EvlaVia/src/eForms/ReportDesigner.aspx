@@ -36,6 +36,17 @@
   <asp:UpdatePanel ID="pnlgrdReport" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <p>Columns</p>
   <dx:ASPxGridView ID="grdReportColumns" runat="server" OnDataBinding="grdReportColumns_DataBinding" />
+  <%-- the columns listed are the report's (COLSTOSHOW: ids##names##widths, each list "♦"-separated) --%>
+  <p><input type="button" id="btnSaveColumns" value="Save columns" onclick="SaveColumns()" /></p>
+  <script type="text/javascript">
+    function SaveColumns() {
+      var l = [[], [], []];
+      document.querySelectorAll('#<%= grdReportColumns.ClientID %> tr[data-key]').forEach(function (tr) {
+        ['ID', 'DisplayName', 'Width'].forEach(function (f, i) { l[i].push(tr.querySelector('td[data-field=' + f + ']').textContent); });
+      });
+      if (l[0].length) __doPostBack('', 'DISPLAYCOLUMNS\u2660\u2660' + l.map(function (a) { return a.join('\u2666'); }).join('##'));
+    }
+  </script>
   <asp:Localize ID="Localize9" runat="server" />
   <asp:Localize ID="Localize10" runat="server" />
   <asp:Localize ID="Localize92" runat="server" />

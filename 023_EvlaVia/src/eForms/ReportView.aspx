@@ -22,6 +22,13 @@
       <dx:ASPxGridView ID="grdReportData" runat="server" AutoGenerateColumns="true" OnDataBinding="grdReportData_DataBinding" />
     </ContentTemplate></asp:UpdatePanel>
   </div>
+  <p id="idMessage" class="message"></p>
+  <script type="text/javascript">
+    // the page's start-up calls: the report's quick filters by a column's value (AUTOFILTERDATA), which this plain
+    // page does not offer, and the message for an id that names no report
+    function FormControls(autoFilters) { }
+    function ShowSharelinkMessage() { document.getElementById('idMessage').textContent = 'The report was not found.'; }
+  </script>
 </form>
 </body>
 </html>
