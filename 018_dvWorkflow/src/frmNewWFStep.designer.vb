@@ -862,7 +862,7 @@ Partial Class frmNewWFStep
         Me.Controls.Add(Me.PanelControl1)
         Me.Controls.Add(Me.cmdCancel)
         Me.Controls.Add(Me.cmdSave)
-        Me.Controls.Add(Me.cmbRemindUnit)
+        Me.tpNotification.Controls.Add(Me.cmbRemindUnit)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.MaximizeBox = False
         Me.MinimizeBox = False
