@@ -191,7 +191,7 @@ namespace EvlaVia.Classes
             AddHistory(tokenid, subtokenid, fid, "Signed", device);
             var next = Common.Query("SELECT TOP 1 SUBTOKENID FROM SIGNREQUEST_RECIPIENTS WHERE TOKENID = @p0 AND STATUS <> 3 ORDER BY RECP_ORDER", tokenid);
             if (next.Rows.Count == 0)
-                Execute("UPDATE SIGNREQUEST_MASTER SET STATUS = 2, LASTACTIVITYDATE = GETDATE() WHERE TOKENID = @p0", tokenid);
+                using (var master = new JalraVex.SignRequestMaster()) master.SignRequest_completed(tokenid);
             else
             {
                 Execute("UPDATE SIGNREQUEST_RECIPIENTS SET STATUS = 1, SENTON = GETDATE() WHERE TOKENID = @p0 AND SUBTOKENID = @p1 AND STATUS = 0", tokenid, next.Rows[0][0]);
