@@ -68,6 +68,9 @@ namespace EvlaVia.Tests
             Assert.Equal("1", PageMethod("CancelSignRequest", "{\"tokenid\":\"" + token + "\"}"));
             Assert.DoesNotContain(token, Post("Main.aspx", list, "__EVENTARGUMENT", "FILLSIGNREQUEST##A90", "TreeMain", "MWSL-SR|MWSL|MW", "cmbSR", "90"));
             Assert.Matches("(?s)data-key=\"" + token + "\"[^>]*>(?:(?!</tr>).)*Cancelled", Post("Main.aspx", list, "__EVENTARGUMENT", "FILLSIGNREQUEST##E90", "TreeMain", "MWSL-SR|MWSL|MW", "cmbSR", "90"));
+            // its file has left the open requests for the history's (getfirstfile finds it there), so a new request may take it
+            Assert.Equal("FL00000001", PageMethod("getfirstfile", "{\"tokenid\":\"" + token + "\"}"));
+            Assert.Equal("false", PageMethod("IsSignRequest", "{\"FFID\":\"FL00000001\"}"));
         }
 
         [Fact]

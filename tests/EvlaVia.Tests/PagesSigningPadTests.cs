@@ -65,6 +65,11 @@ namespace EvlaVia.Tests
             Assert.Equal("2", Sql("SELECT VERSIONS FROM CONTAINER WHERE FILEID = 'FL00000941'").ToString());
             Assert.Equal("310", Sql("SELECT DATALENGTH(DOCUMENT) FROM FILEVERSION WHERE FILEID = 'FL0000094100001'").ToString());
             Assert.NotEqual("310", Sql("SELECT DATALENGTH(DOCUMENT) FROM CONTAINER WHERE FILEID = 'FL00000941'").ToString());
+            // the signer's end page: its Download (cbMain's callback) writes the signed copy under the site's Temp to be fetched
+            string end = "SignRequest/Success.aspx?nextrecp=-1&tokenid=" + token + "&subtokenid=" + sub, page = Get(end);
+            Assert.Contains("Everyone has signed", page);
+            string path = Regex.Match(Post(end, page, "__EVENTTARGET", "cbMain", "__EVENTARGUMENT", "DownloadZipFile##1##Mozilla"), "cbMain_result'\\] = \"[^\"]*(SignRequest/Temp/[^\"]+)\"").Groups[1].Value;
+            Assert.Equal(Sql("SELECT DATALENGTH(DOCUMENT) FROM CONTAINER WHERE FILEID = 'FL00000941'").ToString(), http.GetByteArrayAsync(site.Url + path).Result.Length.ToString());
         }
 
         /// <summary>The authenticator app's code for the secret (RFC 6238: 30-second steps, six digits).</summary>
