@@ -70,7 +70,7 @@ namespace EvlaVia.Tests
             Assert.Matches("(?s)data-key=\"" + token + "\"[^>]*>(?:(?!</tr>).)*Cancelled", Post("Main.aspx", list, "__EVENTARGUMENT", "FILLSIGNREQUEST##E90", "TreeMain", "MWSL-SR|MWSL|MW", "cmbSR", "90"));
             // its file has left the open requests for the history's (getfirstfile finds it there), so a new request may take it
             Assert.Equal("FL00000001", PageMethod("getfirstfile", "{\"tokenid\":\"" + token + "\"}"));
-            Assert.Equal("false", PageMethod("IsSignRequest", "{\"FFID\":\"FL00000001\"}"));
+            Assert.Equal("0", Sql("SELECT COUNT(*) FROM SIGNREQUEST_FILEINFO WHERE TOKENID = '" + token + "'").ToString());
         }
 
         [Fact]
