@@ -79,6 +79,13 @@ namespace System.ServiceProcess
             if (pid == 0) throw new InvalidOperationException("Cannot stop " + s + " service on computer '.'.");
             using (Process kill = Process.Start(new ProcessStartInfo("kill", "-TERM " + pid) { UseShellExecute = false }))
                 kill.WaitForExit();
+            // The program ends with its service, as under the service control manager: once OnStop has run (the lock
+            // is dropped), a program that its own threads keep alive is ended.
+            for (DateTime end = DateTime.UtcNow.AddSeconds(60); Pid(s) == pid && DateTime.UtcNow < end; ) Thread.Sleep(250);
+            for (DateTime end = DateTime.UtcNow.AddSeconds(5); Directory.Exists("/proc/" + pid) && DateTime.UtcNow < end; ) Thread.Sleep(250);
+            if (Directory.Exists("/proc/" + pid))
+                using (Process kill = Process.Start(new ProcessStartInfo("kill", "-KILL " + pid) { UseShellExecute = false }))
+                    kill.WaitForExit();
         }
 
         public void WaitForStatus(ServiceControllerStatus desiredStatus) { WaitForStatus(desiredStatus, TimeSpan.MaxValue); }

@@ -282,6 +282,10 @@ Public Class EditorsUsersProfilesTests
             End Using
             f.Dispose()
         Next
+        ' Each save restarted the jobs service (046); it is stopped again.
+        Using jobs As New ServiceProcess.ServiceController("MelranexJobs")
+            If jobs.Status = ServiceProcess.ServiceControllerStatus.Running Then jobs.Stop()
+        End Using
     End Sub
 
     ' An e-mail capture job with one rule (capture all, the mail filed as PDF in a top folder), added, edited and
