@@ -14,7 +14,7 @@
   function OpenTask(id) { window.open('DocumentTask.aspx?TaskType=' + TaskTypeCode() + '&TID=' + encodeURIComponent(id || ''), '_blank'); }
   function RefreshTasks() { __doPostBack('', 'LOADTASK##'); }
   // the toolbar's and the row menu's items on the selected row (TaskMain.Page_Load reads TaskStatus##id##status##type ...)
-  function SelectedTask() { var r = document.querySelector('#GrdMain tr.dxgvFocusedRow[data-key]'); if (!r) return null; var s = r.querySelector('[data-field=STATUS]'), i = r.querySelector('[data-field=PRIORITYICON] img'); return { id: r.getAttribute('data-key'), status: s ? s.textContent.trim() : '', priority: i && /task_priority/.test(i.getAttribute('src')) ? 'H' : 'N' }; }
+  function SelectedTask() { var r = document.querySelector('#GrdMain tr.dxgvFocusedRow[data-key]'); if (!r) return null; var s = r.querySelector('[data-field=STATUS]'), i = r.querySelector('[data-field=PRIORITYICON] img'); return { id: r.getAttribute('data-key'), status: s ? s.getAttribute('data-status') : '', priority: i && /task_priority/.test(i.getAttribute('src')) ? 'H' : 'N' }; }
   // the row menu (ContextMenuTasks): shown where a task's row is right-clicked, on that row
   document.addEventListener('contextmenu', function (x) {
     var row = x.target.closest('#GrdMain tr[data-key]'), m = document.getElementById('ContextMenuTasks'); if (!row || !m) return;

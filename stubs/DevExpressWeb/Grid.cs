@@ -370,6 +370,8 @@ namespace DevExpress.Web
 
         protected override void RenderContents(HtmlTextWriter writer)
         {
+            // a column's template given after DataBind (RelationForm's icon column) is made for its cells, as DevExpress does
+            if (rows.Count > 0 && Columns.Any(c => c.DataItemTemplate != null && !cells.ContainsKey("0|" + c.Index))) CreateTemplates();
             var table = new Table { CssClass = "dxgvTable" };
             var cols = VisibleColumns;
             if (Settings.ShowColumnHeaders)

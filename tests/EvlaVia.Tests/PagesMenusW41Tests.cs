@@ -70,7 +70,9 @@ namespace EvlaVia.Tests
             list = Post("TaskMain.aspx", list, "__EVENTARGUMENT", "TaskStatus##" + id + "##C##P");
             list = Post("TaskMain.aspx", list, "__EVENTARGUMENT", "FileTask##" + id + "##D##P");
             Assert.Equal("F", Sql("SELECT STATUS FROM TASK WHERE TASKID = '" + id + "'"));
-            Assert.Contains("Renew the lease", Post("TaskMain.aspx", list, "BtnSwitch", "Filed", "btnTaskIn$Checked", "0", "btnPersonal$Checked", "1"));
+            list = Post("TaskMain.aspx", list, "BtnSwitch", "Filed", "btnTaskIn$Checked", "0", "btnPersonal$Checked", "1");
+            Assert.Contains("Renew the lease", list);
+            Assert.Contains("data-status=\"F\">Filed</td>", list);   // the status by its name, its code kept for the toolbar
         }
     
 

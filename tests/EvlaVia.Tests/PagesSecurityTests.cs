@@ -107,6 +107,7 @@ namespace EvlaVia.Tests
             const string url = "RelationForm.aspx?FID=FL00000931";
             string page = Post(url, Get(url), "__EVENTARGUMENT", "NewRelationFL00000932");
             Assert.Contains("data-key=\"FL00000932\"", page);
+            Assert.Contains("<td data-field=\"ICON\" title=\"Others.png\"><img src=\"images/Folder/Others.png\"", page);   // the icon column's template, given after DataBind
             // the relation is listed from the other document too
             Assert.Contains("data-key=\"FL00000931\"", Get("RelationForm.aspx?FID=FL00000932"));
 

@@ -306,6 +306,12 @@ namespace EvlaVia
 
                 e.Cell.Attributes.Add("title", e.GetValue("TASKTITLE").ToString());
             }
+            else if (e.DataColumn.FieldName == "STATUS")
+            {
+                // the status's name (as ClsDocumentTasks.SetStatus names it); its code stays on the cell for the toolbar
+                e.Cell.Attributes.Add("data-status", Convert.ToString(e.CellValue));
+                e.Cell.Text = Convert.ToString(e.CellValue) == "C" ? Resources.Resource.clsTask_Pending : Convert.ToString(e.CellValue) == "D" ? Resources.Resource.clsTask_Status_Done : Resources.Resource.clsTask_Status_Filed;
+            }
         }
         protected void GrdMain_DataBinding(object sender, EventArgs e)
         {

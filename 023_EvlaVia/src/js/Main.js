@@ -9,7 +9,8 @@ function setShowDocViewer(show) { field('hdnshowdocviewer').value = show; }
 function SetImportToFolderID(folderID) { field('HdnImportToFolderID').value = folderID; }
 // the tree is drawn again by the post-back that fills the grid with its focused folder
 function RefreshVirtualTree() { }
-function RefreshTreeFromProperty() { __doPostBack('', 'FillGrid_EXPLORERMODE##'); }
+// (once the page is there: a script the post-back registers runs before the tree's focused folder is in the form)
+function RefreshTreeFromProperty() { if (document.readyState == 'loading') document.addEventListener('DOMContentLoaded', RefreshTreeFromProperty); else __doPostBack('', 'FillGrid_EXPLORERMODE##'); }
 // a grid row's hover image: the plain grid draws none
 function AddImage(row) { }
 function RemoveImage(row) { }

@@ -76,9 +76,10 @@ function OnMainMenuItemClick(s, e) {
     case 'Task': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('DocumentTask.aspx?TaskType=TO&TID=&FID=' + q(mnuRowID()) + '&FNAME=' + q(mnuCell('NAME')), 'Task'); break;
     case 'AddToFavourites': if (mnuNeed(it.id)) __doPostBack('', 'ADDTOFAV##' + it.id); break;
     case 'RemoveFromFavourites': if (mnuNeed(it.id)) __doPostBack('', 'REMOVEFROMFAV##' + it.id); break;
-    // links of the grid's item (else the tree's folder): shared link, public link (SHARELINK), signature request; a
+    // links of the grid's item (else the tree's folder): shared link (the grid's document only, also from the link lists'
+    // toolbar), public link (SHARELINK), signature request; a
     // request link uploads into the tree's folder; the pages close through the functions below
-    case 'TINEWSL': it = mnuItem(); if (mnuNeed(it.id)) mnuOpen('CreateSharedLink.aspx?MODE=N&FFID=' + q(it.id), 'Shared link'); break;
+    case 'TINEWSL': if (mnuNeed(mnuRowID(), 'a document')) mnuOpen('CreateSharedLink.aspx?MODE=N&FFID=' + q(mnuRowID()), 'Shared link'); break;
     case 'PublicLink': if (mnuNeed(it.id)) mnuOpen('SharedLinkConfig.aspx?MODE=' + (mnuValue(it.id, 9) ? 'E' : 'N') + '&FFID=' + q(it.id) + '&TOKENID=' + q(mnuValue(it.id, 9)) + '&NAMEPATH=' + q(it.name), 'Public link'); break;
     case 'TINEWRL': if (mnuNeed(fd, 'a folder')) mnuOpen('createreqlink.aspx?MODE=N&LOC=' + q(fd), 'Request link'); break;
     case 'TINEWSR': if (mnuNeed(mnuRowID(), 'a PDF file')) mnuOpen('CreateSignRequest.aspx?MODE=N&LOC=' + q(mnuRowID()), 'Signature request'); break;
