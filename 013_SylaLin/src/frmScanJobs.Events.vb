@@ -63,9 +63,7 @@ Partial Public Class frmScanJobs
     ''' <summary>The barcode picker's result: the names of the barcodes ticked in its list.</summary>
     Private Sub popBarcode_QueryResultValue(sender As Object, e As QueryResultValueEventArgs) Handles popBarcode.QueryResultValue
         Try
-            gvbarcode.CloseEditor()
-            gvbarcode.UpdateCurrentRow()
-            strBarcdSel = String.Join(",", dtBarcode.Select("BARBLN=True").Select(Function(r) r("BARNAME").ToString))
+            strBarcdSel = BarcodesTicked(gvbarcode, dtBarcode)
             e.Value = strBarcdSel
             popBarcode.ToolTip = strBarcdSel
         Catch ex As Exception
@@ -76,11 +74,7 @@ Partial Public Class frmScanJobs
     ''' <summary>A closed picker's ticks follow the barcodes it shows (a cancelled pick drops the ticks made).</summary>
     Private Sub popBarcode_Closed(sender As Object, e As ClosedEventArgs) Handles popBarcode.Closed
         Try
-            Dim names() As String = CStr(popBarcode.EditValue & "").Split(","c)
-            For Each r As DataRow In dtBarcode.Rows
-                r("BARBLN") = names.Contains(r("BARNAME").ToString)
-            Next
-            dtBarcode.AcceptChanges()
+            TickBarcodesShown(popBarcode.EditValue, dtBarcode)
             chkselbrdcode.Checked = False
         Catch ex As Exception
             WriteLogError(LogLocation.Client, ex)
@@ -145,11 +139,7 @@ Partial Public Class frmScanJobs
     ''' <summary>The cross of an ADR template's row deletes the template.</summary>
     Private Sub repPicDel_Click(sender As Object, e As EventArgs) Handles repPicDel.Click
         Try
-            Dim dr As DataRow = gvadr.GetFocusedDataRow()
-            If dr Is Nothing Then Exit Sub
-            objdb.cmdExecuteNonQuery("DELETE FROM ADR WHERE ADRID=@ADRID", New ArrayList From {"ADRID"}, New ArrayList From {dr("ADRID")})
-            dtADR.Rows.Remove(dr)
-            dtADR.AcceptChanges()
+            DeleteFocusedADR(gvadr, dtADR)
         Catch ex As Exception
             WriteLogError(LogLocation.DB, ex)
         End Try
@@ -239,7 +229,7 @@ Partial Public Class frmScanJobs
     End Sub
 End Class
 
-''' <summary>The pickers' "select all" box of the scan-job dialogs (frmScanJobs, frmScanSettings).</summary>
+''' <summary>The pickers of the scan-job dialogs (frmScanJobs, frmScanSettings): select all, results, ADR rows.</summary>
 Friend Module ScanPickers
     ''' <summary>Ticks or unticks every row of a picker (its check column) when the user clicks the box.</summary>
     Sub TickAll(ByVal check As DevExpress.XtraEditors.CheckEdit, ByVal view As DevExpress.XtraGrid.Views.Grid.GridView, ByVal rows As DataTable, ByVal column As String)
@@ -248,5 +238,30 @@ Friend Module ScanPickers
         For Each r As DataRow In rows.Rows
             r(column) = check.Checked
         Next
+    End Sub
+
+    ''' <summary>The barcode picker's result: the names of the barcodes ticked in its list.</summary>
+    Function BarcodesTicked(ByVal view As DevExpress.XtraGrid.Views.Grid.GridView, ByVal rows As DataTable) As String
+        view.CloseEditor()
+        view.UpdateCurrentRow()
+        Return String.Join(",", rows.Select("BARBLN=True").Select(Function(r) r("BARNAME").ToString))
+    End Function
+
+    ''' <summary>A closed barcode picker's ticks follow the barcodes it shows.</summary>
+    Sub TickBarcodesShown(ByVal shown As Object, ByVal rows As DataTable)
+        Dim names() As String = CStr(shown & "").Split(","c)
+        For Each r As DataRow In rows.Rows
+            r("BARBLN") = names.Contains(r("BARNAME").ToString)
+        Next
+        rows.AcceptChanges()
+    End Sub
+
+    ''' <summary>The cross of an ADR template's row deletes the template (ADR) and its row.</summary>
+    Sub DeleteFocusedADR(ByVal view As DevExpress.XtraGrid.Views.Grid.GridView, ByVal rows As DataTable)
+        Dim dr As DataRow = view.GetFocusedDataRow()
+        If dr Is Nothing Then Exit Sub
+        objdb.cmdExecuteNonQuery("DELETE FROM ADR WHERE ADRID=@ADRID", New ArrayList From {"ADRID"}, New ArrayList From {dr("ADRID")})
+        rows.Rows.Remove(dr)
+        rows.AcceptChanges()
     End Sub
 End Module

@@ -137,9 +137,7 @@ Partial Public Class frmScanSettings
     ''' <summary>The barcode picker's result: the names of the barcodes ticked.</summary>
     Private Sub popBarcode_QueryResultValue(sender As Object, e As QueryResultValueEventArgs) Handles popBarcode.QueryResultValue
         Try
-            gvbarcode.CloseEditor()
-            gvbarcode.UpdateCurrentRow()
-            strBarcdSel = String.Join(",", dtBarcode.Select("BARBLN=True").Select(Function(r) r("BARNAME").ToString))
+            strBarcdSel = BarcodesTicked(gvbarcode, dtBarcode)
             e.Value = strBarcdSel
             popBarcode.ToolTip = strBarcdSel
         Catch ex As Exception
@@ -149,11 +147,7 @@ Partial Public Class frmScanSettings
 
     ''' <summary>A closed picker's ticks follow the barcodes it shows.</summary>
     Private Sub popBarcode_Closed(sender As Object, e As ClosedEventArgs) Handles popBarcode.Closed
-        Dim names() As String = CStr(popBarcode.EditValue & "").Split(","c)
-        For Each r As DataRow In dtBarcode.Rows
-            r("BARBLN") = names.Contains(r("BARNAME").ToString)
-        Next
-        dtBarcode.AcceptChanges()
+        TickBarcodesShown(popBarcode.EditValue, dtBarcode)
         chkSelBrcd.Checked = False
     End Sub
 
@@ -186,11 +180,7 @@ Partial Public Class frmScanSettings
     ''' <summary>The cross of an ADR template's row deletes the template.</summary>
     Private Sub repPicDel_Click(sender As Object, e As EventArgs) Handles repPicDel.Click
         Try
-            Dim dr As DataRow = gvADR.GetFocusedDataRow()
-            If dr Is Nothing Then Exit Sub
-            objdb.cmdExecuteNonQuery("DELETE FROM ADR WHERE ADRID=@ADRID", New ArrayList From {"ADRID"}, New ArrayList From {dr("ADRID")})
-            dtADR.Rows.Remove(dr)
-            dtADR.AcceptChanges()
+            DeleteFocusedADR(gvADR, dtADR)
         Catch ex As Exception
             WriteLog(ex.ToString)
         End Try
