@@ -77,15 +77,18 @@ namespace System.ServiceProcess
             // scripts/sqlserver.sh) is let be and counted stopped until the next Start.
             if (pid == 0 && Query() == ServiceControllerStatus.Running) { Directory.CreateDirectory(LockDir); File.WriteAllText(LockFile(s), "stopped"); return; }
             if (pid == 0) throw new InvalidOperationException("Cannot stop " + s + " service on computer '.'.");
-            using (Process kill = Process.Start(new ProcessStartInfo("kill", "-TERM " + pid) { UseShellExecute = false }))
-                kill.WaitForExit();
+            Signal("TERM", pid);
             // The program ends with its service, as under the service control manager: once OnStop has run (the lock
             // is dropped), a program that its own threads keep alive is ended.
             for (DateTime end = DateTime.UtcNow.AddSeconds(60); Pid(s) == pid && DateTime.UtcNow < end; ) Thread.Sleep(250);
             for (DateTime end = DateTime.UtcNow.AddSeconds(5); Directory.Exists("/proc/" + pid) && DateTime.UtcNow < end; ) Thread.Sleep(250);
-            if (Directory.Exists("/proc/" + pid))
-                using (Process kill = Process.Start(new ProcessStartInfo("kill", "-KILL " + pid) { UseShellExecute = false }))
-                    kill.WaitForExit();
+            if (Directory.Exists("/proc/" + pid)) Signal("KILL", pid);
+        }
+
+        static void Signal(string signal, int pid)
+        {
+            using (Process kill = Process.Start(new ProcessStartInfo("kill", "-" + signal + " " + pid) { UseShellExecute = false }))
+                kill.WaitForExit();
         }
 
         public void WaitForStatus(ServiceControllerStatus desiredStatus) { WaitForStatus(desiredStatus, TimeSpan.MaxValue); }
