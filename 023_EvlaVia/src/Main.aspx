@@ -74,7 +74,7 @@
   <asp:UpdatePanel ID="UPMainTabs" runat="server" UpdateMode="Conditional" OnUnload="UPMainTabs_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxGridViewExporter ID="gvExporter" runat="server" />
   <dx:ASPxGridView ID="GrdMain" runat="server" OnDataBound="GrdMain_DataBound" OnCustomCallback="GrdMain_CustomCallback" OnHtmlDataCellPrepared="GrdMain_HtmlDataCellPrepared" OnHtmlRowCreated="GrdMain_HtmlRowCreated" OnHtmlRowPrepared="GrdMain_HtmlRowPrepared" OnCustomColumnSort="GrdMain_CustomColumnSort" OnInit="GrdMain_Init" OnDataBinding="GrdMain_DataBinding" />
-  <dx:ASPxGridView ID="GrdShare" runat="server" OnHtmlDataCellPrepared="GrdShare_HtmlDataCellPrepared" OnDataBinding="GrdShare_DataBinding" />
+  <dx:ASPxGridView ID="GrdShare" runat="server" KeyFieldName="TOKENID" OnHtmlDataCellPrepared="GrdShare_HtmlDataCellPrepared" OnDataBinding="GrdShare_DataBinding" />
   <dx:ASPxGridView ID="GrdWrkFlowMaster" runat="server" KeyFieldName="INSTANCEID" OnCustomCallback="GrdWrkFlowMaster_CustomCallback" OnHtmlDataCellPrepared="GrdWrkFlowMaster_HtmlDataCellPrepared" OnDataBound="GrdWrkFlowMaster_DataBound" OnDataBinding="GrdWrkFlowMaster_DataBinding" />
   <div id="wfFrame" runat="server"></div>
   <dxs:ASPxScheduler ID="SchCalendar" runat="server" />

@@ -365,8 +365,6 @@ namespace EvlaVia
                 GrdShare.BeginUpdate();
                 GrdShare.Columns.Clear();
                 GrdShare.FilterExpression = "";
-                // the link toolbar (js/MainMenus.js) acts on the focused row's link
-                GrdShare.KeyFieldName = "TOKENID";
                 GrdShare.DataSource = dt;
                 foreach (DataColumn dc in dt.Columns)
                 {

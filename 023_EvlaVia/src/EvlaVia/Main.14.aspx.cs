@@ -150,8 +150,6 @@ namespace EvlaVia
                 objDB.closeConnection();
                 GrdShare.BeginUpdate();
                 GrdShare.Columns.Clear();
-                // the link toolbar (js/MainMenus.js) acts on the focused row's link
-                GrdShare.KeyFieldName = "TOKENID";
                 GrdShare.DataSource = dtLinks;
                 GrdShare.FilterExpression = "";
 
@@ -361,8 +359,6 @@ namespace EvlaVia
                 objDB.closeConnection();
                 GrdShare.BeginUpdate();
                 GrdShare.Columns.Clear();
-                // the link toolbar (js/MainMenus.js) acts on the focused row's link
-                GrdShare.KeyFieldName = "TOKENID";
                 GrdShare.DataSource = dtLinks;
 
                 GrdShare.FilterExpression = "";
