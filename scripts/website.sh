@@ -4,20 +4,24 @@
 # Debian's xsp4 (4.2) cannot start under Debian's Mono 6.8 (its web source holds a Mono.Security TLS type that Mono 6.8
 # no longer has), so the site runs under the same XSP family's FastCGI server (mono-fastcgi-server4) behind nginx.
 # Usage: scripts/website.sh [start|stop]. Settings (environment): EVLAVIA_PORT (8080; the FastCGI server takes the
-# port 1000 above it), EVLAVIA_SITE (~/.evlavia-site: the deployed site), and scripts/sqlserver.sh's SQLSTANDIN_PORT,
-# SQLSTANDIN_DATA, DVSB_DB.
+# port 1000 above it), EVLAVIA_SITE (~/.evlavia-site: the deployed site), WEBADMIN_STATE (~/.webadministration: the
+# IIS stand-in's state, where the site is registered as 017's installer registers it, so that 017's service grid shows
+# and starts/stops it), and scripts/sqlserver.sh's SQLSTANDIN_PORT, SQLSTANDIN_DATA, DVSB_DB.
 set -e
 root="$(cd "$(dirname "$0")/.." && pwd)"
 port="${EVLAVIA_PORT:-8080}"
 site="${EVLAVIA_SITE:-$HOME/.evlavia-site}"
 src="$root/023_EvlaVia/src"
 listening() { (exec 3<>"/dev/tcp/127.0.0.1/$1") 2>/dev/null; }
+state="${WEBADMIN_STATE:-$HOME/.webadministration}"
+name="$(sed -n 's/.*<add key="WebSite" value="\([^"]*\)".*/\1/p' "$src/Web.config")"
+run="$state-$name"   # the IIS stand-in's folder of the site's processes and nginx (stubs/WebAdministration)
 
 fcgi=$((port + 1000))
 stop() {
   # the FastCGI server runs in a process group of its own (xvfb-run, Xvfb, mono): the group is ended
-  [ -f "$site.pid" ] && { kill -- "-$(cat "$site.pid")" 2>/dev/null || true; }
-  for p in "$site.pid" "$site-nginx.pid" "$site-fileserver.pid"; do [ -f "$p" ] && { kill "$(cat "$p")" 2>/dev/null || true; }; rm -f "$p"; done
+  [ -f "$run/site.pid" ] && { kill -- "-$(cat "$run/site.pid")" 2>/dev/null || true; }
+  for p in "$run/site.pid" "$run/nginx.pid.own" "$site-fileserver.pid"; do [ -f "$p" ] && { kill "$(cat "$p")" 2>/dev/null || true; }; rm -f "$p"; done
   return 0
 }
 if [ "$1" = "stop" ]; then stop; exit 0; fi
@@ -35,7 +39,7 @@ fi
 # the site: markup, settings, themes and images beside the compiled assemblies in bin/
 # a Web.config already deployed keeps the settings 017 (the site's manager) wrote into it across a restart
 kept=""; [ -f "$site/Web.config" ] && kept="$(mktemp)" && cp "$site/Web.config" "$kept"
-rm -rf "$site" "$site-nginx" && mkdir -p "$site/bin" "$site/Upload" "$site/Temp" "$site/EmailImages"
+rm -rf "$site" "$run" && mkdir -p "$site/bin" "$site/Upload" "$site/Temp" "$site/EmailImages"
 cp "$src"/bin/Debug/net48/*.dll "$site/bin/"
 cp "$src"/*.aspx "$src"/*.ashx "$src"/*.svc "$src/Global.asax" "$src/Web.config" "$site/"
 mkdir -p "$site/Controls" && cp "$src"/Controls/*.ascx "$site/Controls/"
@@ -53,17 +57,17 @@ sed -i "s|;Password=\"|;Password=$pw\"|" "$site/Web.config"
 
 # under Xvfb: the shared libraries (GalbeRio, JalraVex) are Windows Forms projects whose start needs a display
 MONO_IOMAP=all setsid nohup xvfb-run -a fastcgi-mono-server4 /applications=/:"$site" /socket=tcp:127.0.0.1:$fcgi >"$site.log" 2>&1 &
-echo $! >"$site.pid"
-mkdir -p "$site-nginx/logs"
-cat >"$site-nginx/nginx.conf" <<CONF
+mkdir -p "$run/logs"
+echo $! >"$run/site.pid"
+cat >"$run/nginx.conf" <<CONF
 daemon off;
-pid $site-nginx/nginx.pid;
-error_log $site-nginx/logs/error.log;
+pid $run/nginx.pid;
+error_log $run/logs/error.log;
 events { worker_connections 64; }
 http {
-  access_log $site-nginx/logs/access.log;
-  client_body_temp_path $site-nginx/body; fastcgi_temp_path $site-nginx/fastcgi; proxy_temp_path $site-nginx/proxy;
-  uwsgi_temp_path $site-nginx/uwsgi; scgi_temp_path $site-nginx/scgi;
+  access_log $run/logs/access.log;
+  client_body_temp_path $run/body; fastcgi_temp_path $run/fastcgi; proxy_temp_path $run/proxy;
+  uwsgi_temp_path $run/uwsgi; scgi_temp_path $run/scgi;
   client_max_body_size 30m;
   charset utf-8;   # Mono writes the pages in UTF-8 (its default response encoding) but names no charset
   server {
@@ -80,8 +84,12 @@ http {
   }
 }
 CONF
-nohup nginx -p "$site-nginx" -c "$site-nginx/nginx.conf" >"$site-nginx/logs/stdout.log" 2>&1 &
-echo $! >"$site-nginx.pid"
+nohup nginx -p "$run" -c "$run/nginx.conf" >"$run/logs/stdout.log" 2>&1 &
+echo $! >"$run/nginx.pid.own"
+# the installer's registration: the application pool (017's MelranexAppPool) and the site on its port and folder
+touch "$state"
+{ grep -v -e '^pool|MelranexAppPool|' -e "^site|$name|" -e "^app|$name|" "$state" || true
+  echo "pool|MelranexAppPool||||Started"; echo "site|$name|$port|$site|MelranexAppPool|"; } >"$state.new" && mv "$state.new" "$state"
 for i in $(seq 1 600); do listening "$port" && listening "$fcgi" && break; sleep 0.1; done
 listening "$fcgi" || { cat "$site.log"; exit 1; }
 # the first request starts the application; until it runs, a page asked for in another case (a shared link's

@@ -23,15 +23,19 @@ namespace WebManager
             Text = GalbeRio.ModMain.strDVTitleWeb;
             FormBorderStyle = FormBorderStyle.FixedDialog;
             StartPosition = FormStartPosition.CenterScreen;
-            ClientSize = new System.Drawing.Size(300, 150);
-            var flow = new FlowLayoutPanel { Dock = DockStyle.Fill };
+            ClientSize = new System.Drawing.Size(320, 150);
             txtPassword.Properties.PasswordChar = '*';
             chkRemember.Text = "Remember me";
             btnOK.Text = "OK";
             btnCancel.Text = "Cancel";
-            flow.Controls.AddRange(new Control[] { new Label { Text = "User name", AutoSize = true }, txtUserName,
-                new Label { Text = "Password", AutoSize = true }, txtPassword, chkRemember, btnOK, btnCancel });
-            Controls.Add(flow);
+            // a label and its box on each row, then Remember me, then OK and Cancel at the bottom right
+            txtUserName.SetBounds(110, 15, 195, 22);
+            txtPassword.SetBounds(110, 47, 195, 22);
+            chkRemember.SetBounds(108, 77, 195, 22);
+            btnOK.SetBounds(150, 112, 75, 25);
+            btnCancel.SetBounds(230, 112, 75, 25);
+            Controls.AddRange(new Control[] { new Label { Text = "User name", Location = new System.Drawing.Point(12, 18), AutoSize = true }, txtUserName,
+                new Label { Text = "Password", Location = new System.Drawing.Point(12, 50), AutoSize = true }, txtPassword, chkRemember, btnOK, btnCancel });
             AcceptButton = btnOK;
             CancelButton = btnCancel;
             btnOK.Click += btnOK_Click;

@@ -360,9 +360,8 @@ namespace WebManager
         {
             try
             {
-                // The text is written exactly as entered, apart from trimming, with no numeric
-                // check. An empty box stores an empty MaxSize.
-                Program.setXmlNode("add", "MaxSize", txtFileSize.Text.ToString().Trim(), @"configuration/appSettings", "key", "value", Program.appPath + "\\Web.config");
+                // The box shows megabytes; MaxSize is stored in bytes, as the Save button stores it.
+                Program.setXmlNode("add", "MaxSize", (Convert.ToInt64(txtFileSize.Text.Trim()) * 1024 * 1024).ToString(), @"configuration/appSettings", "key", "value", Program.appPath + "\\Web.config");
             }
             catch (Exception ex)
             {

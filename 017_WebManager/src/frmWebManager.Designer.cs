@@ -220,13 +220,41 @@ namespace WebManager
             this.tpConfiguration.Text = "Configuration";
             this.tcMain.TabPages.Add(this.tpConfiguration);
             var flowtpConfiguration = new System.Windows.Forms.FlowLayoutPanel { Dock = System.Windows.Forms.DockStyle.Fill, AutoScroll = true };
-            flowtpConfiguration.Controls.AddRange(new System.Windows.Forms.Control[] { this.lblServerName, this.txtServerName, this.btnSrvChange, this.lblExistInstance, this.labelControl7, this.spSession, this.labelControl8, this.rdLogin, this.simpleButton1, this.labelControl6, this.leCulture, this.btnCulture, this.labelControl10, this.txtFileSize, this.btnFileSize, this.labelControl15, this.spMaxFile, this.lblExterNode, this.txtExNodeName, this.btnExtNodeName, this.chkPublicShare, this.btnPublicshare, this.lblwatermark, this.txtWatermark, this.btnWaterMarkValues, this.rdgWatermarkpdf });
+            flowtpConfiguration.Controls.AddRange(new System.Windows.Forms.Control[] { this.lblServerName, this.txtServerName, this.btnSrvChange, this.lblExistInstance, this.labelControl7, this.spSession, this.labelControl8, this.rdLogin, this.labelControl6, this.leCulture, this.btnCulture, this.labelControl10, this.txtFileSize, this.btnFileSize, this.labelControl15, this.spMaxFile, this.lblExterNode, this.txtExNodeName, this.btnExtNodeName, this.chkPublicShare, this.btnPublicshare, this.lblwatermark, this.txtWatermark, this.btnWaterMarkValues, this.rdgWatermarkpdf, this.simpleButton1 });
+            // one setting a row: its caption, its box and the button that saves it; Save (simpleButton1) saves them all
+            this.lblServerName.Text = "Melranex server:";
+            this.labelControl7.Text = "Session timeout (minutes):";
+            this.labelControl8.Text = "Remember me on the login page:";
+            this.labelControl6.Text = "Language:";
+            this.labelControl10.Text = "Maximum upload size (MB):";
+            this.labelControl15.Text = "Maximum files per upload:";
+            this.lblExterNode.Text = "External users' node name:";
+            this.chkPublicShare.Text = "Watermark on public shares";
+            this.chkPublicShare.Width = 200;
+            this.lblwatermark.Text = "Watermark text:";
+            this.rdgWatermarkpdf.Size = new System.Drawing.Size(220, 26);
+            this.rdLogin.Size = new System.Drawing.Size(120, 26);
+            foreach (var label in new[] { this.lblServerName, this.labelControl7, this.labelControl8, this.labelControl6, this.labelControl10, this.labelControl15, this.lblExterNode, this.lblwatermark })
+            {
+                label.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.None;
+                label.Size = new System.Drawing.Size(200, 24);
+            }
+            foreach (var last in new System.Windows.Forms.Control[] { this.btnSrvChange, this.spSession, this.rdLogin, this.btnCulture, this.btnFileSize, this.spMaxFile, this.btnExtNodeName, this.btnPublicshare, this.rdgWatermarkpdf })
+                flowtpConfiguration.SetFlowBreak(last, true);
             this.tpConfiguration.Controls.Add(flowtpConfiguration);
             this.tpSite.Tag = "SITE";
             this.tpSite.Text = "Site Information";
             this.tcMain.TabPages.Add(this.tpSite);
             var flowtpSite = new System.Windows.Forms.FlowLayoutPanel { Dock = System.Windows.Forms.DockStyle.Fill, AutoScroll = true };
             flowtpSite.Controls.AddRange(new System.Windows.Forms.Control[] { this.labelControl2, this.lblAppPool, this.labelControl3, this.lblSite, this.labelControl5, this.lblSiteLocation, this.labelControl1, this.lblPortNo, this.gcWeb, this.gcBinding, this.lblUrlTitle, this.lblUrl, this.pnlSiteUrl, this.lblPort, this.txtPort, this.btnSiteUrlEdit });
+            this.labelControl2.Text = "Application pool:";
+            this.labelControl3.Text = "Site:";
+            this.labelControl5.Text = "Location:";
+            this.labelControl1.Text = "Port:";
+            this.lblUrlTitle.Text = "Site URL:";
+            this.lblPort.Text = "Port:";
+            foreach (var last in new System.Windows.Forms.Control[] { this.lblAppPool, this.lblSite, this.lblSiteLocation, this.lblPortNo, this.gcWeb, this.gcBinding })
+                flowtpSite.SetFlowBreak(last, true);
             // the site URL is edited in its panel, unlocked by the edit button (its Tag EDIT, then SAVE)
             this.txtSiteURL.Width = 300;
             this.pnlSiteUrl.Controls.Add(this.txtSiteURL);
@@ -301,27 +329,28 @@ namespace WebManager
             this.btnWaterMarkValues.Text = "Values";
             this.rdLogin.Properties.Items.AddRange(new DevExpress.XtraEditors.Controls.RadioGroupItem[] { new DevExpress.XtraEditors.Controls.RadioGroupItem(0, "No"), new DevExpress.XtraEditors.Controls.RadioGroupItem(1, "Yes") });
             this.rdgWatermarkpdf.Properties.Items.AddRange(new DevExpress.XtraEditors.Controls.RadioGroupItem[] { new DevExpress.XtraEditors.Controls.RadioGroupItem(0, "None"), new DevExpress.XtraEditors.Controls.RadioGroupItem(1, "Text"), new DevExpress.XtraEditors.Controls.RadioGroupItem(2, "Index") });
-            this.btnSrvChange.Text = "SrvChange";
-            this.btnCulture.Text = "Culture";
-            this.btnFileSize.Text = "FileSize";
+            this.btnSrvChange.Text = "Change";
+            this.btnCulture.Text = "Apply";
+            this.btnFileSize.Text = "Apply";
             this.btnEdit.Text = "Edit";
             this.btnDelete.Text = "Delete";
             this.btnCopy.Text = "Copy";
             this.btnLogout.Text = "Logout";
             this.simpleButton1.Text = "Save";
-            this.btnImgBrowse.Text = "ImgBrowse";
-            this.btnLogoApply.Text = "LogoApply";
-            this.btnLogoCancel.Text = "LogoCancel";
+            this.btnImgBrowse.Text = "Browse...";
+            this.btnLogoApply.Text = "Apply";
+            this.btnLogoCancel.Text = "Cancel";
             this.btnSiteUrlEdit.Text = Properties.Resources.button_editurl_caption_edit;
-            this.btnRefreshUser.Text = "RefreshUser";
-            this.btnFavBrowse.Text = "FavBrowse";
-            this.btnExtNodeName.Text = "ExtNodeName";
-            this.btnShareBrowse.Text = "ShareBrowse";
-            this.btnLoginLogoBrowse.Text = "LoginLogoBrowse";
-            this.btnClearConnection.Text = "ClearConnection";
-            this.btnLoginBackground.Text = "LoginBackground";
-            this.btnSharedLinkBG.Text = "SharedLinkBG";
-            this.btnPublicshare.Text = "Publicshare";
+            this.btnRefreshUser.Text = "Refresh";
+            this.btnFavBrowse.Text = "Browse...";
+            this.btnExtNodeName.Text = "Apply";
+            this.btnShareBrowse.Text = "Browse...";
+            this.btnLoginLogoBrowse.Text = "Browse...";
+            this.btnClearConnection.Text = "Clear connection";
+            this.btnClearConnection.Width = 110;
+            this.btnLoginBackground.Text = "Apply";
+            this.btnSharedLinkBG.Text = "Apply";
+            this.btnPublicshare.Text = "Apply";
             this.gvWeb.CustomRowCellEdit += new DevExpress.XtraGrid.Views.Grid.CustomRowCellEditEventHandler(this.gvWeb_CustomRowCellEdit);
             this.trMain.FocusedNodeChanged += new DevExpress.XtraTreeList.FocusedNodeChangedEventHandler(this.trMain_FocusedNodeChanged);
             this.hyperLinkEdit1.OpenLink += new DevExpress.XtraEditors.Controls.OpenLinkEventHandler(this.hyperLinkEdit1_OpenLink);

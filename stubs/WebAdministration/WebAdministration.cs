@@ -178,7 +178,7 @@ namespace Microsoft.Web.Administration
             File.WriteAllText(Path.Combine(Run, "nginx.conf"),
                 "daemon off;\npid " + Run + "/nginx.pid;\nerror_log " + Run + "/logs/error.log;\nevents { worker_connections 64; }\nhttp {\n" +
                 "  access_log " + Run + "/logs/access.log;\n  client_body_temp_path " + Run + "/body; fastcgi_temp_path " + Run + "/fastcgi; proxy_temp_path " + Run + "/proxy;\n" +
-                "  uwsgi_temp_path " + Run + "/uwsgi; scgi_temp_path " + Run + "/scgi;\n  client_max_body_size 30m;\n" +
+                "  uwsgi_temp_path " + Run + "/uwsgi; scgi_temp_path " + Run + "/scgi;\n  client_max_body_size 30m;\n  charset utf-8;\n" +
                 "  server {\n    listen 127.0.0.1:" + Port + ";\n    root " + PhysicalPath + ";\n    index Default.aspx;\n    location / {\n" +
                 "      include /etc/nginx/fastcgi_params;\n      fastcgi_param PATH_INFO \"\";\n      fastcgi_param SCRIPT_FILENAME $document_root$fastcgi_script_name;\n" +
                 "      fastcgi_read_timeout 600;\n      fastcgi_pass 127.0.0.1:" + Fcgi + ";\n    }\n  }\n}\n");

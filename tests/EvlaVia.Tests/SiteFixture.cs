@@ -63,6 +63,7 @@ namespace EvlaVia.Tests
             psi.EnvironmentVariables["SQLSTANDIN_PORT"] = sqlPort.ToString();
             psi.EnvironmentVariables["SQLSTANDIN_DATA"] = data;
             psi.EnvironmentVariables["MONO_REGISTRY_PATH"] = data + "-registry";
+            psi.EnvironmentVariables["WEBADMIN_STATE"] = data + "-iis";
             psi.EnvironmentVariables["DVSB_ADMINPWD"] = AdminPassword;
             using (var p = Process.Start(psi))
             {

@@ -22,9 +22,7 @@ namespace WebManager.Tests
         [Fact]
         public void The_service_grid_lists_the_pool_and_the_site_and_stops_and_starts_the_site()
         {
-            var mgr = new ServerManager();
-            if (mgr.Sites["EvlaVia"] == null) mgr.Sites.Add("EvlaVia", "http", "*:" + fx.SitePort + ":", fx.Site);
-            mgr.CommitChanges();
+            // scripts/website.sh registered the site with the IIS stand-in, as the installer does
             fx.WriteConfig(true);
             R.Program.GetMethod("Applocation").Invoke(null, null);
             R.Program.GetField("WebSiteName").SetValue(null, "EvlaVia");

@@ -142,6 +142,22 @@ namespace WebManager.Tests
         }
 
         [Fact]
+        public void The_upload_size_is_stored_in_bytes_and_Save_writes_each_key_once()
+        {
+            var f = Open();
+            using (new Boxes(DialogResult.Yes))
+            {
+                R.Get<DevExpress.XtraEditors.TextEdit>(f, "txtFileSize").Text = "40";
+                R.Call(f, "btnFileSize_Click", f, EventArgs.Empty);
+                R.Call(f, "simpleButton1_Click", f, EventArgs.Empty);
+            }
+            f.Close();
+            string config = File.ReadAllText(Path.Combine(fx.AppDir, "Web.config"));
+            Assert.Contains("<add key=\"MaxSize\" value=\"41943040\" />", config);
+            Assert.Single(System.Text.RegularExpressions.Regex.Matches(config, "key=\"RemeberMe\""));
+        }
+
+        [Fact]
         public void A_web_connection_is_cleared()
         {
             var f = Open();
@@ -179,9 +195,6 @@ namespace WebManager.Tests
         [Fact]
         public void The_site_is_started_and_stopped_through_the_IIS_stand_in()
         {
-            var mgr = new ServerManager();
-            if (mgr.Sites["EvlaVia"] == null) mgr.Sites.Add("EvlaVia", "http", "*:" + fx.SitePort + ":", fx.Site);
-            mgr.CommitChanges();
             var site = new ServerManager().Sites["EvlaVia"];
             Assert.Equal(ObjectState.Started, site.Start());
             Assert.True(Listening(fx.SitePort));
