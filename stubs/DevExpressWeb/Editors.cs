@@ -616,6 +616,21 @@ namespace DevExpress.Web
         public UploadedFile UploadedFile { get { return UploadedFiles.FirstOrDefault(); } }
         public bool HasFile { get { return UploadedFiles.Any(f => f.IsValid); } }
         public event EventHandler<FileUploadCompleteEventArgs> FileUploadComplete;
+        // the validation settings a page sets on its first load hold for its post-backs, as the control's state
+        protected override object SaveViewState()
+        {
+            var v = ValidationSettings;
+            ViewState["validation"] = new object[] { v.AllowedFileExtensions, v.MaxFileSize, v.MaxFileSizeErrorText, v.NotAllowedFileExtensionErrorText };
+            return base.SaveViewState();
+        }
+        protected override void LoadViewState(object savedState)
+        {
+            base.LoadViewState(savedState);
+            var s = ViewState["validation"] as object[];
+            if (s == null) return;
+            ValidationSettings.AllowedFileExtensions = (string[])s[0]; ValidationSettings.MaxFileSize = (long)s[1];
+            ValidationSettings.MaxFileSizeErrorText = (string)s[2]; ValidationSettings.NotAllowedFileExtensionErrorText = (string)s[3];
+        }
         protected override void OnPreRender(EventArgs e)
         {
             base.OnPreRender(e);
@@ -633,7 +648,16 @@ namespace DevExpress.Web
         {
             // each file's result goes to the client's FileUploadComplete (e.isValid, e.callbackData, e.errorText) once the page is back
             var done = new List<object>();
-            foreach (var f in UploadedFiles) { var a = new FileUploadCompleteEventArgs(f); FileUploadComplete?.Invoke(this, a); done.Add(new Dictionary<string, object> { { "isValid", a.IsValid }, { "callbackData", a.CallbackData ?? "" }, { "errorText", a.ErrorText ?? "" } }); }
+            // a file the validation settings refuse (extension, size) is not handed on: its error text goes back instead
+            foreach (var f in UploadedFiles)
+            {
+                var a = new FileUploadCompleteEventArgs(f);
+                string ext = System.IO.Path.GetExtension(f.FileName);
+                if (ValidationSettings.AllowedFileExtensions.Length > 0 && !ValidationSettings.AllowedFileExtensions.Any(x => string.Equals(x.Trim(), ext, StringComparison.OrdinalIgnoreCase))) { a.IsValid = false; a.ErrorText = ValidationSettings.NotAllowedFileExtensionErrorText; }
+                else if (ValidationSettings.MaxFileSize > 0 && f.ContentLength > ValidationSettings.MaxFileSize) { a.IsValid = false; a.ErrorText = ValidationSettings.MaxFileSizeErrorText; }
+                if (a.IsValid) FileUploadComplete?.Invoke(this, a);
+                done.Add(new Dictionary<string, object> { { "isValid", a.IsValid }, { "callbackData", a.CallbackData ?? "" }, { "errorText", a.ErrorText ?? "" } });
+            }
             JSProperties["uploaded"] = done;
         }
         protected override void AddAttributesToRender(HtmlTextWriter writer)

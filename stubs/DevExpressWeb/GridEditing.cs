@@ -1,10 +1,12 @@
 // Stand-in for DevExpress.Web's grid row editing (added for the web client's signature-request page): a new row
 // posted back to the grid as "INSERTROW|field=value&field=value" (URL-encoded) is validated (RowValidating: its
-// Errors or RowError refuse it) and then handed to RowInserting; CellEditorInitialize is there for markup that
-// wires it (RowUpdating and RowDeleting: Grid.cs). Upload validation's file count and size texts.
+// Errors or RowError refuse it) and then handed to RowInserting; a refused row stays open under the grid with its
+// values and error texts (Update posts it again); CellEditorInitialize is there for markup that
+// wires it (RowUpdating and RowDeleting: Grid.cs). Upload validation's file count, size and extension texts.
 using System;
 using System.Collections.Generic;
 using System.Web;
+using System.Web.UI;
 using DevExpress.Web.Data;
 
 namespace DevExpress.Web
@@ -16,7 +18,8 @@ namespace DevExpress.Web
     public partial class ValidationSettings
     {
         public int MaxFileCount { get; set; }
-        public string MaxFileSizeErrorText { get; set; }
+        public string MaxFileSizeErrorText { get; set; } = "File size exceeds the maximum allowed size";
+        public string NotAllowedFileExtensionErrorText { get; set; } = "This file extension isn't allowed";
     }
 
     public partial class ASPxGridView
@@ -25,8 +28,9 @@ namespace DevExpress.Web
         public event ASPxDataValidationEventHandler RowValidating;
         public event ASPxGridViewEditorEventHandler CellEditorInitialize;
 
-        /// <summary>The errors of the last refused new row ("column: text" lines), shown above the grid.</summary>
-        public string EditErrors { get; private set; }
+        /// <summary>The last new row that validation refused (its posted values and errors), shown open under the grid.</summary>
+        System.Collections.Specialized.NameValueCollection refusedValues;
+        ASPxDataValidationEventArgs refused;
 
         void InsertRow(string encodedValues)
         {
@@ -34,17 +38,33 @@ namespace DevExpress.Web
             var check = new ASPxDataValidationEventArgs { IsNewRow = true };
             foreach (string key in values.AllKeys) if (key != null) check.NewValues[key] = values[key];
             RowValidating?.Invoke(this, check);
-            if (check.HasErrors)
-            {
-                var lines = new List<string>();
-                foreach (var kv in check.Errors) lines.Add((kv.Key.Caption ?? kv.Key.Name) + ": " + kv.Value);
-                if (!string.IsNullOrEmpty(check.RowError)) lines.Add(check.RowError);
-                EditErrors = string.Join("\n", lines);
-                return;
-            }
+            if (check.HasErrors) { refusedValues = values; refused = check; return; }
             var e = new ASPxDataInsertingEventArgs();
             foreach (string key in check.NewValues.Keys) e.NewValues[key] = check.NewValues[key];
             RowInserting?.Invoke(this, e);
+        }
+
+        /// <summary>The refused new row: an editor per posted column with its error text, the row's error, Update and Cancel.</summary>
+        public override void RenderEndTag(HtmlTextWriter writer)
+        {
+            if (refused != null && Page != null)
+            {
+                writer.Write("<div class=\"dxgvEditingRow\">");
+                foreach (var c in VisibleColumns)
+                {
+                    if (c.FieldName == null || refusedValues[c.FieldName] == null) continue;
+                    string error;
+                    refused.Errors.TryGetValue(c, out error);
+                    writer.Write("<label>" + HttpUtility.HtmlEncode(c.Caption ?? c.FieldName) + " <input type=\"text\" data-field=\"" + HttpUtility.HtmlAttributeEncode(c.FieldName) +
+                        "\" value=\"" + HttpUtility.HtmlAttributeEncode(refusedValues[c.FieldName]) + "\" /></label> ");
+                    if (error != null) writer.Write("<span class=\"dxeErrorCell\" style=\"color:#c00\">" + HttpUtility.HtmlEncode(error) + "</span> ");
+                }
+                if (!string.IsNullOrEmpty(refused.RowError)) writer.Write("<div class=\"dxgvEditingErrorRow\" style=\"color:#c00\">" + HttpUtility.HtmlEncode(refused.RowError) + "</div>");
+                string update = "var q=[];this.parentNode.querySelectorAll('input[data-field]').forEach(function(i){q.push(encodeURIComponent(i.getAttribute('data-field'))+'='+encodeURIComponent(i.value));});" +
+                    Page.ClientScript.GetPostBackEventReference(this, "INSERTROW|").Replace("'INSERTROW|'", "'INSERTROW|'+q.join('&')") + ";return false;";
+                writer.Write("<a href=\"#\" onclick=\"" + HttpUtility.HtmlAttributeEncode(update) + "\">Update</a> <a href=\"#\" onclick=\"this.parentNode.remove();return false;\">Cancel</a></div>");
+            }
+            base.RenderEndTag(writer);
         }
     }
 }

@@ -198,9 +198,10 @@ namespace GdPicture10
         public int GetSignatureCount()
         {
             Set(GdPictureStatus.OK);
-            if (doc == null || doc.AcroForm == null) return 0;
+            var form = doc == null ? null : doc.Internals.Catalog.Elements.GetDictionary("/AcroForm");   // PDFsharp's AcroForm getter throws where there is none
+            if (form == null) return 0;
             int n = 0;
-            foreach (var f in AllFields(doc.AcroForm.Elements.GetArray("/Fields")))
+            foreach (var f in AllFields(form.Elements.GetArray("/Fields")))
                 if (f.Elements.GetName("/FT") == "/Sig") n++;
             return n;
         }

@@ -76,7 +76,7 @@ newUrl + "'; </script>");
                     //If rememberme cookie exist, get the values and populate
                     if (Request.Cookies[Request.QueryString["tokenid"]] != null)
                     {
-                        txtPassword.Text = "";
+                        txtPassword.Text = ModMain.DecryptStringWeb(Request.Cookies[Request.QueryString["tokenid"]]["PWD"]);
                     }
 
 
@@ -209,7 +209,7 @@ newUrl + "'; </script>");
                 {
 
                     HttpCookie cookie = new HttpCookie(((JalraVex.MelranexSharedLink.ShareLink)HttpContext.Current.Session[tokenid]).TOKENID);
-                    cookie.Values["PWD"] = ModMain.EncryptString(pwd, "ENCRYPTION_KEY_PLACEHOLDER");
+                    cookie.Values["PWD"] = ModMain.EncryptString(pwd, "1m22vvv5");
                     cookie.Expires = DateTime.Now.AddYears(1);
                     HttpContext.Current.Response.Cookies.Add(cookie);
 
@@ -334,7 +334,7 @@ newUrl + "'; </script>");
                 {
 
                     HttpCookie cookie = new HttpCookie(((JalraVex.MelranexSharedLink.ShareLink)HttpContext.Current.Session[tokenid]).TOKENID);
-                    cookie.Values["PWD"] = ModMain.EncryptString(pwd, "ENCRYPTION_KEY_PLACEHOLDER");
+                    cookie.Values["PWD"] = ModMain.EncryptString(pwd, "1m22vvv5");
                     cookie.Expires = DateTime.Now.AddYears(1);
                     HttpContext.Current.Response.Cookies.Add(cookie);
 
