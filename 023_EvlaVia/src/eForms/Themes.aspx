@@ -5,11 +5,14 @@
 <asp:Content ID="Content2" ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
   <asp:Localize ID="Localize1" runat="server" />
   <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-  <p>Theme <select id="idThemesList" runat="server"></select></p>
+  <%-- choosing a theme posts "GETTHEMEDATA♦♦<id>"; the page comes back with it chosen, and its name and style (the
+       theme list the page keeps, THEMEDATA stored HTML-encoded) fill the boxes --%>
+  <p>Theme <select id="idThemesList" runat="server" onchange="__doPostBack('', 'GETTHEMEDATA\u2666\u2666' + this.value)"></select></p>
+  <% System.Data.DataRow chosen = idThemesList.SelectedIndex > 0 && Session["ThemeList"] != null ? Array.Find(((System.Data.DataTable)Session["ThemeList"]).Select(), r => Convert.ToString(r["THEMEID"]) == idThemesList.Value) : null; %>
   <%-- plainest client script: a theme's name and its style (THEMEDATA, as text) saved new ("Create New.." chosen) or
        over the theme chosen, copied or deleted, posted as the code-behind reads them --%>
-  <p>Name <input type="text" id="idThemeName" /></p>
-  <p>Style <textarea id="idThemeData" rows="4" cols="60"></textarea></p>
+  <p>Name <input type="text" id="idThemeName" value="<%: chosen == null ? "" : Convert.ToString(chosen["THEMENAME"]) %>" /></p>
+  <p>Style <textarea id="idThemeData" rows="4" cols="60"><%: chosen == null ? "" : Server.HtmlDecode(Convert.ToString(chosen["THEMEDATA"])) %></textarea></p>
   <p><input type="button" id="idSaveTheme" value="Save" onclick="SaveTheme()" />
     <input type="button" id="idDupThemes" value="Copy" onclick="__doPostBack('', 'CREATEDUPLICATETHEME')" />
     <input type="button" id="idDelThemes" value="Delete" onclick="if (confirm('Delete the theme chosen?')) __doPostBack('', 'DELETETHEME')" /></p>
