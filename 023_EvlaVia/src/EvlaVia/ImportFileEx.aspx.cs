@@ -3712,7 +3712,7 @@ namespace EvlaVia
                             DupFolder["SDATE"] = objFileInfo.LastWriteTime;
                             DupFolder["SICONID"] = System.IO.Path.GetExtension(DR["FILENAME"].ToString()).ToUpper().Replace(".", "");
 
-                            System.Data.DataTable dt = GetFileProfileProperties(DR["FILEQUEUEID"].ToString());
+                            System.Data.DataTable dt = GetFileProfileProperties(DR["FILEQUEUEID"].ToString()) ?? new System.Data.DataTable();   // none: no profile where the file goes
 
                             if (dt.Rows.Count > 0)
                             {
