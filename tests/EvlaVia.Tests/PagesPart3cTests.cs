@@ -64,9 +64,10 @@ namespace EvlaVia.Tests
             Assert.Contains("lease.pdf", form);
             var send = new Dictionary<string, string> { { "__EVENTARGUMENT", "SEND" }, { "chkExpiry", "chkExpiry" }, { "DTExpiry", System.DateTime.Today.AddDays(7).ToString("yyyy-MM-dd") } };
             Assert.Contains("Please add a recipient.", Post(http, page, form, new Dictionary<string, string>(send)));
-            // a recipient with a malformed address is refused by the grid's row check
+            // a recipient with a malformed address is refused by the grid's row check: the row stays open with its error text
             string refused = Post(http, page, form, new Dictionary<string, string> { { "__EVENTTARGET", "GRDRecep" }, { "__EVENTARGUMENT", "INSERTROW|RecptName=Erin+Signer&RecptEmail=erin-at-example" } });
-            Assert.DoesNotContain("erin-at-example", refused);
+            Assert.DoesNotMatch("<td[^>]*>erin-at-example</td>", refused);
+            Assert.Matches("value=\"erin-at-example\" /></label> <span[^>]*>Invalid Email-ID.</span>", refused);
             string added = Post(http, page, form, new Dictionary<string, string> { { "__EVENTTARGET", "GRDRecep" }, { "__EVENTARGUMENT", "INSERTROW|RecptName=Erin+Signer&RecptEmail=erin@example.org" } });
             Assert.Matches("<td[^>]*>erin@example.org</td>", added);
             // a password asked for and not given; an expiry date in the past

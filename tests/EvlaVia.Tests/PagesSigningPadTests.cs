@@ -57,8 +57,12 @@ namespace EvlaVia.Tests
             Assert.Equal("1", Call("SignRequest/WebForm1.aspx/AddSignReqEvent", "{\"tokenid\":\"" + token + "\",\"subtokenid\":\"" + sub + "\",\"fileid\":\"FL00000941\",\"device\":\"Mozilla\"}"));
             Assert.Equal("Viewed", Sql("SELECT ACTIVITY FROM SIGNREQUEST_HISTORY WHERE TOKENID = '" + token + "' AND FILEID = 'FL00000941'"));
             Certificate("UR0001");
+            // the signing takes the document's signatures off first: a PDF without a form has none, and nothing is logged
+            string log = System.IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData), "Melranex", "DVClient_Log.log");
+            long logged = System.IO.File.Exists(log) ? new System.IO.FileInfo(log).Length : 0;
             Assert.Equal("true\u2660-1", Call("SignRequest/WebForm1.aspx/ExecuteSignature", "{\"SID\":\"|f0,100,700,120,40,1,Sign,0,\",\"images\":\"|" + png +
                 "\",\"fid\":\"FL00000941\",\"subtokenid\":\"" + sub + "\",\"tokenid\":\"" + token + "\",\"device\":\"Mozilla\"}"));
+            using (var f = new System.IO.FileStream(log, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)) { f.Position = logged; Assert.DoesNotContain("PdfAcroForm", new System.IO.StreamReader(f).ReadToEnd()); }
             Assert.Equal("3", Sql("SELECT STATUS FROM SIGNREQUEST_RECIPIENTS WHERE SUBTOKENID = '" + sub + "'").ToString());
             Assert.Equal("2", Sql("SELECT STATUS FROM SIGNREQUEST_MASTER WHERE TOKENID = '" + token + "'").ToString());
             // the signed copy is the file's new version (the sender's explorer shows version 2), the unsigned one kept
