@@ -52,9 +52,9 @@ namespace DevExpress.Web
                 writer.Write("<div class=\"dxgvEditingRow\">");
                 foreach (var c in VisibleColumns)
                 {
-                    if (c.FieldName == null || refusedValues[c.FieldName] == null) continue;
                     string error;
                     refused.Errors.TryGetValue(c, out error);
+                    if (c.FieldName == null || (refusedValues[c.FieldName] == null && error == null)) continue;
                     writer.Write("<label>" + HttpUtility.HtmlEncode(c.Caption ?? c.FieldName) + " <input type=\"text\" data-field=\"" + HttpUtility.HtmlAttributeEncode(c.FieldName) +
                         "\" value=\"" + HttpUtility.HtmlAttributeEncode(refusedValues[c.FieldName]) + "\" /></label> ");
                     if (error != null) writer.Write("<span class=\"dxeErrorCell\" style=\"color:#c00\">" + HttpUtility.HtmlEncode(error) + "</span> ");

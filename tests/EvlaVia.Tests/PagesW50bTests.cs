@@ -16,9 +16,8 @@ namespace EvlaVia.Tests
         [Fact]
         public void AShareLinksRememberedVisitorFindsThePasswordFilledInOnTheNextVisit()
         {
-            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000971', 'brief.txt', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x62726965, 'N')");
             LoginToExplorer();
-            const string create = "CreateSharedLink.aspx?MODE=N&FFID=FL00000971";
+            const string create = "CreateSharedLink.aspx?MODE=N&FFID=FL00000001";
             string form = http.GetStringAsync(site.Url + create).Result;
             string token = Regex.Match(form, "name=\"hdnTokenID\" value=\"([0-9A-F]{32})\"").Groups[1].Value;
             Post(http, create, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SHARE##" }, { "txtSubject", "Brief" }, { "tknEmail", "someone@example.org" }, { "chkPassword", "chkPassword" }, { "txtPassword", "Secret#7" } });
@@ -77,12 +76,11 @@ namespace EvlaVia.Tests
         [Fact]
         public void AnImportedFileWhoseNameTheFolderHoldsIsOfferedInTheUnprocessedList()
         {
-            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000972', 'agenda50.txt', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x61676e64, 'N')");
             LoginToExplorer();
-            string dropped = Upload("FileUpload.ashx", "agenda50.txt", "second agenda");
             const string url = "ImportFileEx.aspx?FDID=FD00000001";
-            string form = Post(url, Get(url), "__EVENTARGUMENT", "AttachFiles##" + dropped);
-            Assert.Contains("OnCloseClick('true');", Post(url, form, "__EVENTARGUMENT", "ValidateProfileProperties"));
+            string import(string text) => Post(url, Post(url, Get(url), "__EVENTARGUMENT", "AttachFiles##" + Upload("FileUpload.ashx", "agenda50.txt", text)), "__EVENTARGUMENT", "ValidateProfileProperties");
+            Assert.Contains("OnCloseClick('false');", import("first agenda"));
+            Assert.Contains("OnCloseClick('true');", import("second agenda"));   // the name is taken now
             Assert.Matches("data-field=\"NAME\">agenda50.txt<", Get("unprocessedlist.aspx?DEST=FD00000001&OPERATION=UPLOAD"));
         }
     }
