@@ -716,7 +716,6 @@ Partial Class frmServer
         Me.PanelControl6.Controls.Add(Me.cmbProfile)
         Me.PanelControl6.Controls.Add(Me.lblProfile)
         Me.PanelControl6.Controls.Add(Me.lblExportType)
-        Me.PanelControl6.Controls.Add(Me.btnExportTo)
         Me.PanelControl6.Controls.Add(Me.cmbExportType)
         resources.ApplyResources(Me.PanelControl6, "PanelControl6")
         Me.PanelControl6.Name = "PanelControl6"

@@ -673,8 +673,7 @@ Partial Public Class frmServer
     End Sub
 
     ''' <summary>Saves the automatic stamp where the import, scan and Office clients read it.</summary>
-    Private Sub btnStampSave_OpenLink(sender As Object, e As DevExpress.XtraEditors.Controls.OpenLinkEventArgs) Handles btnStampSave.OpenLink
-        e.Handled = True
+    Private Sub btnStampSave_Click(sender As Object, e As EventArgs) Handles btnStampSave.Click
         Try
             SaveServerSetting("ENABLEAUTOSTAMP", chkAutoDocStamp.Checked.ToString.ToUpperInvariant)
             SaveServerSetting("AUTOSTAMPIDFORMULA", txtAutomaticStamp.Text)
@@ -687,8 +686,7 @@ Partial Public Class frmServer
         End Try
     End Sub
 
-    Private Sub btnStampCancel_OpenLink(sender As Object, e As DevExpress.XtraEditors.Controls.OpenLinkEventArgs) Handles btnStampCancel.OpenLink
-        e.Handled = True
+    Private Sub btnStampCancel_Click(sender As Object, e As EventArgs) Handles btnStampCancel.Click
         LoadOtherSettings()
     End Sub
 

@@ -408,6 +408,7 @@ Partial Class frmServer
         resources.ApplyResources(Me.rdoExit, "rdoExit")
         Me.rdoExit.MenuManager = Me.bmGuard
         Me.rdoExit.Name = "rdoExit"
+        Me.rdoExit.Properties.Items.AddRange(New DevExpress.XtraEditors.Controls.RadioGroupItem() {New DevExpress.XtraEditors.Controls.RadioGroupItem(resources.GetObject("rdoExit.Properties.Items"), resources.GetString("rdoExit.Properties.Items1")), New DevExpress.XtraEditors.Controls.RadioGroupItem(resources.GetObject("rdoExit.Properties.Items2"), resources.GetString("rdoExit.Properties.Items3"))})
         Me.rdoExit.Properties.Appearance.BackColor = System.Drawing.Color.Transparent
         Me.rdoExit.Properties.Appearance.Options.UseBackColor = True
         Me.rdoExit.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder

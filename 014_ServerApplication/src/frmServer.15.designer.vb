@@ -1199,6 +1199,7 @@ Partial Public Class frmServer
         Me.grpReports.Controls.Add(Me.btnCheckoutFileReport)
         Me.grpReports.Controls.Add(Me.lblCheckoutFileList)
         Me.grpReports.Controls.Add(Me.grdReport)
+        Me.grpReports.Controls.Add(Me.btnExportTo)
         Me.grpReports.Controls.Add(Me.btnVersionReport)
         Me.grpReports.Controls.Add(Me.spnVersion)
         Me.grpReports.Controls.Add(Me.lblVersions)

@@ -368,9 +368,9 @@ Partial Class obveFen
         Me.tmTime.Location = New System.Drawing.Point(386, 30)
         Me.tmTime.Name = "tmTime"
         Me.tmTime.Properties.Mask.EditMask = "hh:mm"
-        Me.tmTime.Size = New System.Drawing.Size(70, 20)
+        Me.tmTime.Size = New System.Drawing.Size(90, 20)
         Me.cmbAmPm.Enabled = False
-        Me.cmbAmPm.Location = New System.Drawing.Point(462, 30)
+        Me.cmbAmPm.Location = New System.Drawing.Point(482, 30)
         Me.cmbAmPm.Name = "cmbAmPm"
         Me.cmbAmPm.Properties.Items.AddRange(New Object() {"AM", "PM"})
         Me.cmbAmPm.Properties.TextEditStyle = DevExpress.XtraEditors.Controls.TextEditStyles.DisableTextEditor

@@ -69,8 +69,9 @@ Partial Class FrmChangePassword
         '
         resources.ApplyResources(Me.pbxLogin, "pbxLogin")
         Me.pbxLogin.Name = "pbxLogin"
-        Me.pbxLogin.Properties.Appearance.BackColor = System.Drawing.SystemColors.Window
+        Me.pbxLogin.Properties.Appearance.BackColor = System.Drawing.Color.Transparent
         Me.pbxLogin.Properties.Appearance.Options.UseBackColor = True
+        Me.pbxLogin.Properties.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
         Me.pbxLogin.Properties.ShowMenu = False
         '
         'txtCon
