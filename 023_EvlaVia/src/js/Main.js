@@ -51,6 +51,7 @@ function TreeMain_FocusedNodeChanged() {
 // the workflow grid's context menu acts on its focused row (the instance; a row clicked is focused by the grid's
 // post-back): the pages open in WFProcessWindow
 function ContextMenuWFGrid_ItemClick(name) {
+  mnuHideMenus();
   var row = document.querySelector('#GrdWrkFlowMaster tr.dxgvFocusedRow, #GrdWrkFlowMaster tr.dxFocused'), id = row ? row.getAttribute('data-key') : null;
   if (!id) return;
   var tree = (field('TreeMain_FK').value || '').split('|')[0], url = null;

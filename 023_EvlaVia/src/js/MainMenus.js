@@ -119,14 +119,16 @@ function mnuSearch(box) { box = box || mnuSearchBox(); var o = document.getEleme
 document.addEventListener('keydown', function (x) { if (x.key == 'Enter' && /^btnSearchMain_new[12]$/.test(x.target.id)) { x.preventDefault(); mnuSearch(x.target.id); } });
 function OnProfileSearchClick(s, e) { e.processOnServer = false; mnuOpen('ProfileSearch.aspx', 'Profile search'); }
 
-// the context menus: shown where the grid's row or the tree's folder is right-clicked
-function mnuHideMenus() { ['ContextMenuMainGrid', 'ContextMenuEmptyGrid'].forEach(function (id) { var m = document.getElementById(id); if (m) m.style.display = 'none'; }); }
+// the context menus: shown where the grid's row, the tree's folder or the workflow grid's row is right-clicked, moved
+// in to fit the window
+function mnuHideMenus() { ['ContextMenuMainGrid', 'ContextMenuEmptyGrid', 'ContextMenuWFGrid'].forEach(function (id) { var m = document.getElementById(id); if (m) m.style.display = 'none'; }); }
 document.addEventListener('contextmenu', function (x) {
-  var row = x.target.closest('#GrdMain tr[data-key]'), node = x.target.closest('#TreeMain li[data-key]');
-  var m = document.getElementById(row ? 'ContextMenuMainGrid' : node ? 'ContextMenuEmptyGrid' : '');
+  var row = x.target.closest('#GrdMain tr[data-key]'), node = x.target.closest('#TreeMain li[data-key]'), wf = x.target.closest('#GrdWrkFlowMaster tr[data-key]');
+  var m = document.getElementById(row ? 'ContextMenuMainGrid' : node ? 'ContextMenuEmptyGrid' : wf ? 'ContextMenuWFGrid' : '');
   if (!m) return;
   x.preventDefault();
   if (row) { GrdMain.SetFocusedRowIndex(GrdMain.rows().indexOf(row)); }
+  if (wf) GrdWrkFlowMaster.SetFocusedRowIndex(GrdWrkFlowMaster.rows().indexOf(wf));
   // a tree node right-clicked becomes the focused one (its path, key first, as the tree posts it)
   if (node && !node.classList.contains('dxtlFocusedNode')) {
     var path = [], li; for (li = node; li; li = li.parentElement.closest('#TreeMain li[data-key]')) path.push(li.getAttribute('data-key'));
@@ -134,9 +136,11 @@ document.addEventListener('contextmenu', function (x) {
     document.querySelectorAll('#TreeMain li.dxtlFocusedNode').forEach(function (f) { f.classList.remove('dxtlFocusedNode'); }); node.classList.add('dxtlFocusedNode');
   }
   if (row && sessionStorage.getItem('wfMenuFor') != mnuRowID()) { mnuWorkflowMenu(mnuRowID(), GrdMain.rows().indexOf(row), x.clientX, x.clientY); return; }
-  m.style.cssText = 'display:block;position:fixed;background:#fff;border:1px solid #888;z-index:900;left:' + x.clientX + 'px;top:' + x.clientY + 'px';
+  m.style.cssText = 'display:block;position:fixed;background:#fff;border:1px solid #888;z-index:900;left:0;top:0';
+  m.style.left = Math.max(0, Math.min(x.clientX, window.innerWidth - m.offsetWidth)) + 'px';
+  m.style.top = Math.max(0, Math.min(x.clientY, window.innerHeight - m.offsetHeight)) + 'px';
 });
-document.addEventListener('click', function (x) { if (!x.target.closest('#ContextMenuMainGrid,#ContextMenuEmptyGrid')) mnuHideMenus(); });
+document.addEventListener('click', function (x) { if (!x.target.closest('#ContextMenuMainGrid,#ContextMenuEmptyGrid,#ContextMenuWFGrid')) mnuHideMenus(); });
 document.addEventListener('DOMContentLoaded', function () {
   mnuHideMenus();
   // the pages name the popups also under their client names (parent._GeneralWindow.Hide() ...)
