@@ -4296,6 +4296,7 @@ BEGIN
         UPDATE FOLDERSTRUCTURE SET FOLDERDELETEFLAG = 'N', SELFDELETEFLAG = NULL, DELETEDDATE = NULL, DELETEBY = NULL WHERE FOLDERID = @CUR
         SELECT @CUR = FOLDERHEADER FROM FOLDERSTRUCTURE WHERE FOLDERID = @CUR
     END
+    EXEC ADDAUDITEVENT @FILEFOLDERID, @UID, 16, 2, NULL, 0   -- the audit trail's Restored
 END
 GO
 -- 023 EvlaVia (WF_WorkFlowHistory): an instance's history in three tables: the instance (names for its managers and
