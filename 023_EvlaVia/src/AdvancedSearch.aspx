@@ -77,11 +77,11 @@
     <dx:ASPxHiddenField ID="hf" runat="server" />
     <dx:ASPxGridView ID="gvprofile" runat="server" KeyFieldName="ID" OnRowUpdating="gvprofile_RowUpdating" OnRowDeleting="gvprofile_RowDeleting" OnRowDeleted="gvprofile_RowDeleted">
       <Columns>
-        <dx:GridViewDataTextColumn FieldName="CONDITION" />
-        <dx:GridViewDataTextColumn FieldName="PROFILENAME" />
-        <dx:GridViewDataTextColumn FieldName="PROPERTYNAME" />
-        <dx:GridViewDataTextColumn FieldName="CRITERIA" />
-        <dx:GridViewDataTextColumn FieldName="PROPERTYVALUE" />
+        <dx:GridViewDataTextColumn FieldName="CONDITION" Caption="Condition" />
+        <dx:GridViewDataTextColumn FieldName="PROFILENAME" Caption="Profile" />
+        <dx:GridViewDataTextColumn FieldName="PROPERTYNAME" Caption="Index" />
+        <dx:GridViewDataTextColumn FieldName="CRITERIA" Caption="Criteria" />
+        <dx:GridViewDataTextColumn FieldName="PROPERTYVALUE" Caption="Value" />
       </Columns>
     </dx:ASPxGridView>
     <dx:ASPxLabel ID="lblProfsrch" runat="server" />

@@ -69,7 +69,7 @@ document.addEventListener('change', function (x) {
   <dx:ASPxComboBox ID="cmbAudit" runat="server" />
   <dx:ASPxLabel ID="lblAudit" runat="server" Text="Audit events" />
   <dx:ASPxCheckBox ID="chkAuditAll" runat="server" Text="All" />
-  <dx:ASPxCheckBox ID="chk_Blank" runat="server" Text=" " />
+  <dx:ASPxCheckBox ID="chk_Blank" runat="server" Text=" " ClientVisible="false" />
   <dx:ASPxCheckBox ID="chkAudit_View" runat="server" Text="View" />
   <dx:ASPxCheckBox ID="chkAudit_ImportScan" runat="server" Text="Import/Scan" />
   <dx:ASPxCheckBox ID="chkAudit_Copy" runat="server" Text="Copy" />
@@ -118,7 +118,7 @@ document.addEventListener('change', function (x) {
   <dx:ASPxLabel ID="lblAlertAt" runat="server" Text="At" />
   <dx:ASPxTimeEdit ID="teAlert_at" runat="server" />
   <dx:ASPxCheckBox ID="chkAlert_Checkall" runat="server" Text="All" />
-  <dx:ASPxCheckBox ID="ASPxCheckBox1" runat="server" Text=" " />
+  <dx:ASPxCheckBox ID="ASPxCheckBox1" runat="server" Text=" " ClientVisible="false" />
   <dx:ASPxCheckBox ID="chkAlert_View" runat="server" Text="View" />
   <dx:ASPxCheckBox ID="chkAlert_ImportScan" runat="server" Text="Import/Scan" />
   <dx:ASPxCheckBox ID="chkAlert_Copy" runat="server" Text="Copy" />

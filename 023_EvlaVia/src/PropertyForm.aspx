@@ -50,11 +50,11 @@
     <dx:ASPxLabel ID="ASPxLabel3" runat="server" />
     <dx:ASPxImage ID="imgIconFolder" runat="server" /><br />
     <asp:LinkButton ID="LinkButton1" runat="server" Text="Change icon" />
-    <dx:ASPxCheckBox ID="chkDisplayProf" runat="server" Text="Display Prof" /><br />
+    <dx:ASPxCheckBox ID="chkDisplayProf" runat="server" Text="Display profile" /><br />
     <table><tr id="trCheckout" runat="server"><td><dx:ASPxLabel ID="lblCheckOutBy" runat="server" Text="Check Out By" /></td><td><dx:ASPxLabel ID="lblCheckOutByFileFolder" runat="server" Text=":" /></td><td><dx:ASPxLabel ID="txtCheckout" runat="server" /></td></tr></table>
     <table><tr id="trFolderTemplate" runat="server"><td><dx:ASPxLabel ID="lblFolderTemplate" runat="server" Text="Folder Template" /></td><td><dx:ASPxLabel ID="lblFolderTemplateFileFolder" runat="server" Text=":" /></td><td><dx:ASPxLabel ID="txtFoldeTemplate" runat="server" /></td></tr></table>
     <table><tr id="trVersion" runat="server"><td><dx:ASPxLabel ID="lblVersionNotes" runat="server" Text="Version Notes" /></td><td><dx:ASPxTextBox ID="txtVersionNote" runat="server" /></td></tr></table>
-    <table><tr id="trOCR" runat="server"><td><dx:ASPxLabel ID="lblOCRStatus" runat="server" Text="OCRStatus" /></td><td><dx:ASPxLabel ID="lblOCRStatusFileFolder" runat="server" Text=":" /></td><td><dx:ASPxLabel ID="txtOCRStatus" runat="server" /></td><td><dx:ASPxLabel ID="lblReOCR" runat="server" Text="Re OCR" /></td><td><dx:ASPxCheckBox ID="chkboxReOCR" runat="server" Text="box Re OCR" /></td></tr></table>
+    <table><tr id="trOCR" runat="server"><td><dx:ASPxLabel ID="lblOCRStatus" runat="server" Text="OCR status" /></td><td><dx:ASPxLabel ID="lblOCRStatusFileFolder" runat="server" Text=":" /></td><td><dx:ASPxLabel ID="txtOCRStatus" runat="server" /></td><td><dx:ASPxLabel ID="lblReOCR" runat="server" Text="OCR again" /></td><td><dx:ASPxCheckBox ID="chkboxReOCR" runat="server" Text=" " /></td></tr></table>
     <dx:ASPxLabel ID="lblDigitalSign" runat="server" Text="Digital Sign" />
     <dx:ASPxLabel ID="lblDigitalSignStatus" runat="server" Text="Digital Sign Status" />
     <dx:ASPxLabel ID="lblSection" runat="server" Text="Section" />
@@ -122,7 +122,7 @@
     <dx:ASPxPanel ID="ASPxPanel1" runat="server" />
     <dx:ASPxLabel ID="lblAudit" runat="server" Text="Audit" />
     <dx:ASPxCheckBox ID="chkAuditAll" runat="server" Text="Audit All" /><br />
-    <dx:ASPxCheckBox ID="chk_Blank" runat="server" Text="_Blank" /><br />
+    <dx:ASPxCheckBox ID="chk_Blank" runat="server" Text=" " ClientVisible="false" /><br />
     <dx:ASPxCheckBox ID="chkAudit_View" runat="server" Text="View" /><br />
     <dx:ASPxCheckBox ID="chkAudit_ImportScan" runat="server" Text="Import Scan" /><br />
     <dx:ASPxCheckBox ID="chkAudit_Copy" runat="server" Text="Copy" /><br />
@@ -136,7 +136,7 @@
     <dx:ASPxCheckBox ID="chkAudit_UndoCheckout" runat="server" Text="Undo Checkout" /><br />
     <dx:ASPxCheckBox ID="chkAudit_Scanned" runat="server" Text="Scanned" /><br />
     <dx:ASPxCheckBox ID="chkAudit_Shared" runat="server" Text="Shared" /><br />
-    <dx:ASPxCheckBox ID="chkAudit_WFComplete" runat="server" Text="WFComplete" /><br />
+    <dx:ASPxCheckBox ID="chkAudit_WFComplete" runat="server" Text="Workflow completed" /><br />
     <dx:ASPxCheckBox ID="chkAudit_SharedSpace" runat="server" Text="Shared Space" /><br />
     <dx:ASPxCheckBox ID="chkAudit_Version" runat="server" Text="Version" /><br />
     <dx:ASPxCheckBox ID="chkAudit_AuditSetting" runat="server" Text="Audit Setting" /><br />
@@ -149,12 +149,12 @@
     <dx:ASPxCheckBox ID="chkAudit_Overwrite" runat="server" Text="Overwrite" /><br />
     <dx:ASPxCheckBox ID="chkAudit_DocNoteChange" runat="server" Text="Doc Note Change" /><br />
     <dx:ASPxCheckBox ID="chkAudit_AssignFlag" runat="server" Text="Assign Flag" OnCheckedChanged="chkAudit_AssignFlag_CheckedChanged" /><br />
-    <dx:ASPxCheckBox ID="chkAudit_WFInitiate" runat="server" Text="WFInitiate" /><br />
-    <dx:ASPxCheckBox ID="chkAudit_WFCancel" runat="server" Text="WFCancel" /><br />
+    <dx:ASPxCheckBox ID="chkAudit_WFInitiate" runat="server" Text="Workflow started" /><br />
+    <dx:ASPxCheckBox ID="chkAudit_WFCancel" runat="server" Text="Workflow cancelled" /><br />
     <dx:ASPxCheckBox ID="chkAudit_Inherit" runat="server" Text="Inherit" /><br />
   </fieldset>
   <fieldset id="tabColumns"><legend>Columns</legend>
-    <dx:ASPxCheckBox ID="ChkPropertyDisplay" runat="server" Text="Chk Property Display" /><br />
+    <dx:ASPxCheckBox ID="ChkPropertyDisplay" runat="server" Text="Customize columns" /><br />
     <dx:ASPxGridView ID="gvDefaultColumn" runat="server" /><br />
     <dx:ASPxGridView ID="gvIndex" runat="server" /><br />
     <dx:ASPxButton ID="btnRight" runat="server" Text="Right" AutoPostBack="false" />
@@ -164,13 +164,13 @@
     <asp:HiddenField ID="hdnColumnAllUser" runat="server" />
     <dx:ASPxButton ID="btnTop" runat="server" Text="Top" AutoPostBack="false" />
     <dx:ASPxButton ID="btnBottom" runat="server" Text="Bottom" AutoPostBack="false" />
-    <dx:ASPxCheckBox ID="chkColumn_subfolders" runat="server" Text="Column_subfolders" /><br />
-    <dx:ASPxCheckBox ID="chkColumn_Allusers" runat="server" Text="Column_Allusers" /><br />
+    <dx:ASPxCheckBox ID="chkColumn_subfolders" runat="server" Text="Apply to subfolders" /><br />
+    <dx:ASPxCheckBox ID="chkColumn_Allusers" runat="server" Text="Apply to all users" /><br />
   </fieldset>
   <fieldset id="tabAlerts"><legend>Alerts</legend>
     <dx:ASPxLabel ID="lblAlertName" runat="server" Text="Alert Name" />
     <dx:ASPxTextBox ID="txtEmailAlertName" runat="server" /><br />
-    <dx:ASPxButton ID="btnAlert_Delete" runat="server" Text="Alert_Delete" AutoPostBack="false" />
+    <dx:ASPxButton ID="btnAlert_Delete" runat="server" Text="Delete alert" AutoPostBack="false" />
     <dx:ASPxLabel ID="lblUserEmail" runat="server" Text="User Email" />
     <dx:ASPxTextBox ID="txtUserEmail" runat="server" /><br />
     <dx:ASPxLabel ID="ASPxLabel1" runat="server" />
@@ -182,7 +182,7 @@
     <dx:ASPxTimeEdit ID="cmbAlertTime" runat="server" /><br />
     <asp:HiddenField ID="hdnEmailAlertName" runat="server" />
     <dx:ASPxCheckBox ID="chkAlert_CheckAll" runat="server" Text="Check All" /><br />
-    <dx:ASPxCheckBox ID="ASPxCheckBox1" runat="server" Text="ASPx Check Box1" /><br />
+    <dx:ASPxCheckBox ID="ASPxCheckBox1" runat="server" Text=" " ClientVisible="false" /><br />
     <dx:ASPxCheckBox ID="chkAlert_View" runat="server" Text="View" /><br />
     <dx:ASPxCheckBox ID="chkAlert_ImportScan" runat="server" Text="Import Scan" /><br />
     <dx:ASPxCheckBox ID="chkAlert_Copy" runat="server" Text="Copy" /><br />
@@ -196,7 +196,7 @@
     <dx:ASPxCheckBox ID="chkAlert_UndoCheckout" runat="server" Text="Undo Checkout" /><br />
     <dx:ASPxCheckBox ID="chkAlert_Scanned" runat="server" Text="Scanned" /><br />
     <dx:ASPxCheckBox ID="chkAlert_Shared" runat="server" Text="Shared" /><br />
-    <dx:ASPxCheckBox ID="chkAlert_WFComplete" runat="server" Text="WFComplete" /><br />
+    <dx:ASPxCheckBox ID="chkAlert_WFComplete" runat="server" Text="Workflow completed" /><br />
     <dx:ASPxCheckBox ID="chkAlert_SharedSpace" runat="server" Text="Shared Space" /><br />
     <dx:ASPxCheckBox ID="chkAlert_Version" runat="server" Text="Version" /><br />
     <dx:ASPxCheckBox ID="chkAlert_AuditSetting" runat="server" Text="Audit Setting" /><br />
@@ -209,21 +209,21 @@
     <dx:ASPxCheckBox ID="chkAlert_Overwrite" runat="server" Text="Overwrite" /><br />
     <dx:ASPxCheckBox ID="chkAlert_DocNoteChange" runat="server" Text="Doc Note Change" /><br />
     <dx:ASPxCheckBox ID="chkAlert_AssignFlag" runat="server" Text="Assign Flag" /><br />
-    <dx:ASPxCheckBox ID="chkAlert_WFInitiate" runat="server" Text="WFInitiate" /><br />
-    <dx:ASPxCheckBox ID="chkAlert_WFCancel" runat="server" Text="WFCancel" /><br />
+    <dx:ASPxCheckBox ID="chkAlert_WFInitiate" runat="server" Text="Workflow started" /><br />
+    <dx:ASPxCheckBox ID="chkAlert_WFCancel" runat="server" Text="Workflow cancelled" /><br />
     <dx:ASPxCheckBox ID="chkAlert_Inherit" runat="server" Text="Inherit" /><br />
   </fieldset>
   <fieldset id="tabSections"><legend>Sections</legend>
-    <dx:ASPxLabel ID="lblSecSelection" runat="server" Text="Sec Selection" />
+    <dx:ASPxLabel ID="lblSecSelection" runat="server" Text="Sections" />
     <dx:ASPxRadioButtonList ID="rdSections" runat="server" /><br />
     <dx:ASPxGridView ID="gvSection" runat="server" /><br />
-    <dx:ASPxButton ID="cmdUpSec" runat="server" Text="Up Sec" AutoPostBack="false" />
-    <dx:ASPxButton ID="cmdDownSec" runat="server" Text="Down Sec" AutoPostBack="false" />
+    <dx:ASPxButton ID="cmdUpSec" runat="server" Text="Up" AutoPostBack="false" />
+    <dx:ASPxButton ID="cmdDownSec" runat="server" Text="Down" AutoPostBack="false" />
     <dx:ASPxButton ID="cmdAddSection" runat="server" Text="Add Section" AutoPostBack="false" ClientSideEvents-Click="function(){window.open('Section.aspx?MODE=N', 'Section');}" />
     <dx:ASPxButton ID="cmdEditSection" runat="server" Text="Edit Section" AutoPostBack="false" />
     <dx:ASPxButton ID="cmdRemoveSection" runat="server" Text="Remove Section" AutoPostBack="false" />
-    <dx:ASPxButton ID="cmdRemAllSec" runat="server" Text="Rem All Sec" AutoPostBack="false" />
-    <dx:ASPxLabel ID="lblSecSelection0" runat="server" Text="Sec Selection0" />
+    <dx:ASPxButton ID="cmdRemAllSec" runat="server" Text="Remove all sections" AutoPostBack="false" />
+    <dx:ASPxLabel ID="lblSecSelection0" runat="server" Text=" " />
   </fieldset>
   </ContentTemplate></asp:UpdatePanel>
   <dx:ASPxButton ID="btnOK" runat="server" Text="OK" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('','PerformSave##0##0##0##0');}" />

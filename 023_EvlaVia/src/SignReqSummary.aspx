@@ -24,7 +24,7 @@
   <dx:ASPxLabel ID="ASPxLabel5" runat="server" Text="Token" />
   <dx:ASPxLabel ID="lblToken" runat="server" />
   <dx:ASPxGridViewExporter ID="exporter" runat="server" GridViewID="gdEventLog" />
-  <dx:ASPxGridView ID="gdEventLog" runat="server" OnDataBinding="gvEvent_DataBinding" />
+  <dx:ASPxGridView ID="gdEventLog" runat="server" OnDataBinding="gvEvent_DataBinding"><Columns><dx:GridViewDataTextColumn FieldName="SRNO" Caption="No." /><dx:GridViewDataTextColumn FieldName="FILEID" Visible="false" /><dx:GridViewDataTextColumn FieldName="FILENAME" Caption="File" /><dx:GridViewDataTextColumn FieldName="ACTIVITYDATE" Caption="Date" /><dx:GridViewDataTextColumn FieldName="IPADRESS" Caption="IP address" /><dx:GridViewDataTextColumn FieldName="DEVICE" Caption="Device" /><dx:GridViewDataTextColumn FieldName="ACTIVITY" Caption="Activity" /><dx:GridViewDataTextColumn FieldName="RECIPIENTNAME" Caption="Recipient" /></Columns></dx:ASPxGridView>
   <dx:ASPxMenu ID="mnuExporter" runat="server" OnItemClick="mnuExporter_ItemClick"><Items><dx:MenuItem Text="Export"><Items><dx:MenuItem Name="TIPDF" Text="PDF" /><dx:MenuItem Name="TIXLS" Text="XLS" /><dx:MenuItem Name="TIXLSX" Text="XLSX" /><dx:MenuItem Name="TIRTF" Text="RTF" /><dx:MenuItem Name="TICSV" Text="CSV" /></Items></dx:MenuItem></Items></dx:ASPxMenu>
   <dx:ASPxButton ID="btnOK" runat="server" Text="OK" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('','UPDATEEXPIRY_PSWD');}" />
 </form>

@@ -31,10 +31,12 @@ namespace DevExpress.Web
         public ITemplate DataItemTemplate { get; set; }
         public string Name { get; set; }
         public string Caption { get; set; }
-        public bool Visible { get; set; } = true;
+        bool visible = true;
+        public bool Visible { get { return visible; } set { visible = value; if (value && visibleIndex < 0) visibleIndex = 0; } }
         int visibleIndex;
-        // as in DevExpress, a column given a place (0 or more) shows; -1 leaves it as it was
-        public int VisibleIndex { get { return visibleIndex; } set { visibleIndex = value; if (value >= 0) Visible = true; } }
+        // as in DevExpress, a column given a place (0 or more) shows, one given -1 is hidden (its cells are drawn hidden,
+        // so that the pages' scripts still read them)
+        public int VisibleIndex { get { return visibleIndex; } set { visibleIndex = value; if (value >= 0) visible = true; } }
         public Unit Width { get; set; }
         public int Index { get; internal set; }
         public ASPxGridView Grid { get; internal set; }
@@ -377,7 +379,7 @@ namespace DevExpress.Web
             if (Settings.ShowColumnHeaders)
             {
                 var header = new TableRow();
-                foreach (var c in cols) header.Cells.Add(new TableHeaderCell { Text = headers.ContainsKey(c) ? "" : HttpUtility.HtmlEncode(c.Caption ?? c.FieldName ?? c.Name) });
+                foreach (var c in cols) { header.Cells.Add(new TableHeaderCell { Text = headers.ContainsKey(c) ? "" : HttpUtility.HtmlEncode(c.Caption ?? c.FieldName ?? c.Name) }); if (c.VisibleIndex < 0) header.Cells[header.Cells.Count - 1].Style["display"] = "none"; }
                 table.Rows.Add(header);
             }
             if (rows.Count == 0 && !string.IsNullOrEmpty(SettingsText.EmptyDataRow))
@@ -398,8 +400,9 @@ namespace DevExpress.Web
                     if (d != null && !string.IsNullOrEmpty(d.PropertiesEdit.DisplayFormatString) && v != null && !(v is DBNull))
                         text = string.Format(d.PropertiesEdit.DisplayFormatString.Contains("{") ? d.PropertiesEdit.DisplayFormatString : "{0:" + d.PropertiesEdit.DisplayFormatString + "}", v);
                     var cell = new TableCell { Text = cells.ContainsKey(i + "|" + c.Index) ? "" : HttpUtility.HtmlEncode(text) };
-                    if (c is GridViewDataImageColumn && cell.Text != "") cell.Text = "<img src=\"" + HttpUtility.HtmlAttributeEncode(text) + "\" alt=\"\" />";   // an image column shows the image its value names
+                    if (c is GridViewDataImageColumn && cell.Text != "") cell.Text = "<img src=\"" + HttpUtility.HtmlAttributeEncode(string.Format(((GridViewDataImageColumn)c).PropertiesImage.ImageUrlFormatString ?? "{0}", text)) + "\" alt=\"\" />";   // an image column shows the image its value names
                     cell.Attributes["data-field"] = c.FieldName ?? c.Name ?? "";
+                    if (c.VisibleIndex < 0) cell.Style["display"] = "none";
                     tr.Cells.Add(cell);
                     if (d != null) HtmlDataCellPrepared?.Invoke(this, new ASPxGridViewTableDataCellEventArgs(cell, d, i, key, v) { Grid = this });
                 }

@@ -254,7 +254,7 @@ namespace EvlaVia
                             SignReqHistory_eventlog item = objsignreq.SignReqHistoryEventlog[i];
                             dr["SRNO"] = k;
                             dr["FILEID"] = item.FileID;
-                            dr["FILENAME"] = item.FileName;
+                            dr["FILENAME"] = objsignreq.SignFileInfo.Where(f => f != null && f.FileID == item.FileID).Select(f => f.FileName).DefaultIfEmpty(item.FileName).First();   // the history names only the file id
                             dr["ACTIVITYDATE"] = item.ActivityDate;
                             dr["IPADRESS"] = item.IPAddress;
                             dr["DEVICE"] = item.Device;
