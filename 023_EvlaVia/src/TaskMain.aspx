@@ -62,8 +62,8 @@
     <dx:ASPxButton ID="BtnSwitch" runat="server" OnClick="BtnSwitch_Click" />
     <dx:ASPxGridView ID="GrdMain" runat="server" KeyFieldName="TASKID" AutoGenerateColumns="false" OnHtmlDataCellPrepared="GrdMain_HtmlDataCellPrepared" OnDataBinding="GrdMain_DataBinding">
       <Columns>
-        <dx:GridViewDataImageColumn FieldName="PRIORITYICON" Caption=" " />
-        <dx:GridViewDataImageColumn FieldName="ATTACHMENTICON" Caption=" " />
+        <dx:GridViewDataImageColumn FieldName="PRIORITYICON" Caption=" " PropertiesImage-ImageUrlFormatString="images/Task/{0}" />
+        <dx:GridViewDataImageColumn FieldName="ATTACHMENTICON" Caption=" " PropertiesImage-ImageUrlFormatString="images/Task/{0}" />
         <dx:GridViewDataTextColumn FieldName="TASKTITLE" Caption="Task" />
         <dx:GridViewDataTextColumn Name="ColAssignedByTo" FieldName="USERNAME" Caption="Assigned" />
         <dx:GridViewDataTextColumn Name="ColUserNote" FieldName="NOTEFLAG" Caption="Note" />
