@@ -11,6 +11,7 @@ function HideProcessWindow() { }
 // New relation: the document browser (several items) hands the chosen ids to AddDocs
 function OpenDocBrowser() { window.open('DocumentBrowser.aspx?openmode=3', 'DocBrowser', 'width=700,height=560'); }
 function AddDocs(ids) { if (ids) __doPostBack('', 'NewRelation' + ids); }
+function RelationFocused(s, e) { if (s.GetFocusedRowIndex() >= 0) ToolBarRelation.GetItemByName('DeleteRelation').SetEnabled(true); }
 function DeleteRelation() {
   var ids = [];
   document.querySelectorAll('#_GridviewRelation tr.dxgvFocusedRow').forEach(function (r) { ids.push(r.getAttribute('data-key')); });
@@ -21,11 +22,12 @@ function DeleteRelation() {
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
   <asp:UpdatePanel ID="UPRelation" runat="server" UpdateMode="Conditional"><ContentTemplate>
-    <dx:ASPxMenu ID="ToolBarRelation" runat="server"><Items>
-      <dx:MenuItem Name="NewRelation" Text="New relation" NavigateUrl="javascript:OpenDocBrowser();" />
-      <dx:MenuItem Name="DeleteRelation" Text="Remove relation" NavigateUrl="javascript:DeleteRelation();" />
+    <dx:ASPxMenu ID="ToolBarRelation" runat="server" ClientSideEvents-ItemClick="function(s, e) { if (e.item.name == 'NewRelation') OpenDocBrowser(); else DeleteRelation(); }"><Items>
+      <dx:MenuItem Name="NewRelation" Text="New relation" />
+      <dx:MenuItem Name="DeleteRelation" Text="Remove relation" />
     </Items></dx:ASPxMenu>
-    <dx:ASPxGridView ID="_GridviewRelation" runat="server" KeyFieldName="FFID" AutoGenerateColumns="false"
+    <%-- a row clicked (the grid's focused row, also as the page comes back from the click) enables Remove --%>
+    <dx:ASPxGridView ID="_GridviewRelation" runat="server" KeyFieldName="FFID" AutoGenerateColumns="false" ClientSideEvents-FocusedRowChanged="RelationFocused" ClientSideEvents-Init="RelationFocused"
         OnHtmlRowCreated="_GridviewRelation_HtmlRowCreated" OnHtmlDataCellPrepared="_GridviewRelation_HtmlDataCellPrepared">
       <Columns>
         <dx:GridViewDataColumn FieldName="ICON" Caption=" " />
