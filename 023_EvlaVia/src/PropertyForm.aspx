@@ -8,7 +8,9 @@
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>Properties</title><link rel="stylesheet" href="css/site.css" />
-<script type="text/javascript">function HideProcessWindow() { } function ClosePropertyPage() { if (parent.GeneralWindow) parent.GeneralWindow.Hide(); }</script></head>
+<script type="text/javascript">function HideProcessWindow() { } function ClosePropertyPage() { if (parent.GeneralWindow) parent.GeneralWindow.Hide(); }
+// OK and Apply: the profile picked in the Profiles tab (its PROFILEID; 0 when the tab was not opened)
+function PickedProfile() { var r = document.querySelector('#gvProfile input[name=gvProfileDefault]:checked'); return r ? r.value : '0'; }</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" EnablePageMethods="true" />
@@ -65,7 +67,14 @@
     <dx:ASPxRadioButton ID="rdProfile1" runat="server" Text="Custom" GroupName="rdProfile" onclick="__doPostBack('','ProfileSelectionChanged##1');" /><br />
     <dx:ASPxRadioButton ID="rdProfile2" runat="server" Text="From template" GroupName="rdProfile" onclick="__doPostBack('','ProfileSelectionChanged##2');" /><br />
     <dx:ASPxComboBox ID="cbProfileTemplate" runat="server" /><br />
-    <dx:ASPxGridView ID="gvProfile" runat="server" /><br />
+    <%-- the profiles, the folder's documents' own one (DEFAULTPROFILE) picked; OK and Apply post the one picked --%>
+    <dx:ASPxGridView ID="gvProfile" runat="server" KeyFieldName="PROFILEID" AutoGenerateColumns="false">
+      <Columns>
+        <dx:GridViewDataColumn FieldName="DEFAULTPROFILE" Caption="Default"><DataItemTemplate><input type="radio" name="gvProfileDefault" onclick="event.stopPropagation();" value='<%# Eval("PROFILEID") %>' <%# Convert.ToBoolean(Eval("DEFAULTPROFILE")) ? "checked=\"checked\"" : "" %> /></DataItemTemplate></dx:GridViewDataColumn>
+        <dx:GridViewDataTextColumn FieldName="PROFILENAME" Caption="Profile" />
+        <dx:GridViewDataTextColumn FieldName="PROFILEDESC" Caption="Description" />
+      </Columns>
+    </dx:ASPxGridView><br />
   </fieldset>
   <fieldset id="tabIndexes"><legend>Indexes</legend>
     <dx:ASPxCheckBox ID="chkProfile" runat="server" Text="Profile" /><br />
@@ -226,9 +235,9 @@
     <dx:ASPxLabel ID="lblSecSelection0" runat="server" Text=" " />
   </fieldset>
   </ContentTemplate></asp:UpdatePanel>
-  <dx:ASPxButton ID="btnOK" runat="server" Text="OK" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('','PerformSave##0##0##0##0');}" />
+  <dx:ASPxButton ID="btnOK" runat="server" Text="OK" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('','PerformSave##' + PickedProfile() + '##0##0##0');}" />
   <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(){ClosePropertyPage();}" />
-  <dx:ASPxButton ID="btnApply" runat="server" Text="Apply" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('','PerformSave##0##0##1##0');}" />
+  <dx:ASPxButton ID="btnApply" runat="server" Text="Apply" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('','PerformSave##' + PickedProfile() + '##0##1##0');}" />
   <asp:HiddenField ID="hdnIsCabinet" runat="server" />
   <asp:HiddenField ID="hdnIconId" runat="server" />
   <asp:HiddenField ID="folderIcon" runat="server" />

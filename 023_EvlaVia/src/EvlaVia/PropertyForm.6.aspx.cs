@@ -422,6 +422,9 @@ namespace EvlaVia
                         if (rdProfile2.Checked && cbProfileTemplate.Value != null) OtherRow["PROFILEID"] = cbProfileTemplate.Value.ToString();
                         Exec(con, tran, "UPDATE FOLDERSTRUCTURE SET PROFILEID = @p0 WHERE FOLDERID = @p1",
                             OtherRow["PROFILEID"].ToString() == "" ? (object)DBNull.Value : OtherRow["PROFILEID"].ToString(), FFID);
+                        // the profile picked in the list: the one its documents take (GETALL's DEFAULTPROFILE)
+                        if (strProfile != "0")
+                            Exec(con, tran, "UPDATE FOLDERSTRUCTURE SET PROFID = @p0 WHERE FOLDERID = @p1", strProfile, FFID);
                     }
                     tran.Commit();
                 }
