@@ -15,7 +15,9 @@ namespace DevExpress.Web.ASPxTreeList
         public TreeListNode(string key) { Key = key; }
         public string Key { get; }
         public object DataItem { get; set; }
-        public bool Expanded { get; set; }
+        bool expanded;
+        /// <summary>As in DevExpress's virtual mode, a node collapsed drops its children and one expanded creates them again.</summary>
+        public bool Expanded { get { return expanded; } set { if (expanded == value) return; expanded = value; Owner?.ExpandedChanged(this); } }
         public bool Selected { get; set; }
         public bool AllowSelect { get; set; } = true;
         public bool HasChildren { get; set; }
@@ -146,8 +148,14 @@ namespace DevExpress.Web.ASPxTreeList
         internal void FocusNode(TreeListNode n) { focused = n; }
         public TreeListNode FindNodeByKeyValue(string key) { EnsureNodes(); TreeListNode n; return key != null && all.TryGetValue(key, out n) ? n : null; }
         public void RefreshVirtualTree() { roots.Clear(); all.Clear(); built = false; focused = null; }
-        public void ExpandAll() { foreach (var n in all.Values) n.Expanded = true; }
-        public void CollapseAll() { foreach (var n in all.Values) n.Expanded = false; }
+        public void ExpandAll() { foreach (var n in new List<TreeListNode>(all.Values)) n.Expanded = true; }
+        public void CollapseAll() { foreach (var n in new List<TreeListNode>(all.Values)) n.Expanded = false; }
+        internal void ExpandedChanged(TreeListNode n)
+        {
+            if (VirtualModeCreateChildren == null) return;
+            if (!n.Expanded) { var drop = new List<TreeListNode>(n.ChildNodes); for (int i = 0; i < drop.Count; i++) { drop.AddRange(drop[i].ChildNodes); all.Remove(drop[i].Key); } n.ChildNodes.Clear(); if (drop.Contains(focused)) focused = n; }
+            else if (n.HasChildren && n.ChildNodes.Count == 0) n.ChildNodes.AddRange(CreateChildren(n.DataItem, n));
+        }
         public List<TreeListNode> GetSelectedNodes() { var l = new List<TreeListNode>(); foreach (var n in all.Values) if (n.Selected) l.Add(n); return l; }
         public List<TreeListNode> Nodes { get { EnsureNodes(); return roots; } }
         public TreeListNode RootNode { get { var r = new TreeListNode(null); r.ChildNodes.AddRange(Nodes); return r; } }
