@@ -119,7 +119,8 @@
   <dx:ASPxPopupControl ID="GeneralWindow" runat="server" />
   <dx:ASPxPopupControl ID="ASPxPopupControl2" runat="server" />
   <dx:PopupControlContentControl ID="PopupControlContentControl3" runat="server" />
-  <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server" />
+  <%-- a status saved in New status (FlagEntry) is offered in the row menu's Status submenu once the window closes --%>
+  <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server" ClientSideEvents-CloseUp="function(s, e) { if (/FlagEntry/.test(s.GetContentIFrame().src)) __doPostBack('', 'UpdateContextMenu##TOUPDATE'); }" />
   <dx:PopupControlContentControl ID="PopupControlContentControl2" runat="server" />
   <dx:ASPxPopupControl ID="RightSideWindow_Docviewer" runat="server" />
   <dx:PopupControlContentControl ID="PopupControlContentControl11" runat="server" />

@@ -103,7 +103,7 @@ namespace DevExpress.Web
     SetClientVisible: function (v) { this.SetVisible(v); },
     IsVisible: function () { return this.GetVisible(); },
     Show: function () { var e = this.GetMainElement(); if (!e) return; if (/Popup/.test(this.c.kind)) { e.style.cssText += ';position:fixed;left:3%;top:3%;width:94%;height:92%;background:#fff;border:1px solid #888;z-index:1000;overflow:auto'; var f = e.querySelector('iframe'); if (f) f.style.cssText = 'width:100%;height:92%;border:0'; } e.style.display = 'block'; },
-    Hide: function () { var e = this.GetMainElement(); if (e) e.style.display = 'none'; },
+    Hide: function () { var e = this.GetMainElement(); if (!e || e.style.display == 'none') return; e.style.display = 'none'; this.raise('CloseUp'); },   // a popup closed raises CloseUp
     SetHeaderText: function (t) { var e = this.GetMainElement(); if (!e) return; var h = e.querySelector('.dxHeader'); if (!h) { h = document.createElement('div'); h.className = 'dxHeader'; e.insertBefore(h, e.firstChild); } h.textContent = t; },
     GetContentIFrame: function () { var e = this.GetMainElement(); if (!e) return null; var f = e.querySelector('iframe'); if (!f) { f = document.createElement('iframe'); f.name = this.name + '_CIF'; f.style.cssText = 'width:100%;height:92%;border:0'; e.appendChild(f); } return f; },
     GetContentIFrameWindow: function () { var f = this.GetContentIFrame(); return f && f.contentWindow; },
