@@ -13,6 +13,8 @@
 function HideProcessWindow() { }
 function disp_Error_msg(text) { alert(text); }
 function Win_Close_Refresh() {
+  // (a new index's save registers it before the page's fields are there)
+  if (document.readyState == 'loading') { document.addEventListener('DOMContentLoaded', Win_Close_Refresh); return; }
   var page = window.opener || (window.parent != window ? window.parent : null);
   if (page && page.IndexSaved) page.IndexSaved(document.getElementById('txtIndexName').value);
   else if (page && page.__doPostBack) page.__doPostBack('', 'REFRESH');
