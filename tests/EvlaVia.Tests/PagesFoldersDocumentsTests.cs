@@ -77,6 +77,7 @@ namespace EvlaVia.Tests
                 { row.Groups[1].Value + "$FocusedRow", row.Groups[2].Value.Substring(7) } });
             Assert.Equal("N", Sql("SELECT FILEDELETEFLAG FROM CONTAINER WHERE FILEID = '" + doc + "'"));
             Assert.DoesNotContain("data-key=\"" + doc + "\"", restored);
+            Assert.Equal("UR0001", Sql("SELECT USERID FROM AUDITEVENT WHERE FILEID = '" + doc + "' AND EVENT = 16"));   // the audit trail's Restored
         }
 
         [Fact]
