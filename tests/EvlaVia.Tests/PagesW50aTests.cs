@@ -45,6 +45,11 @@ namespace EvlaVia.Tests
             Assert.DoesNotContain("<th>USERTYPE</th>", Get("Users_Groups.aspx"));
             string main = Get("Main.aspx");
             Assert.Contains("<th style=\"display:none;\">PATH</th>", Post("Main.aspx", main, "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##", "TreeMain", "FD00000001|0"));
+            // a signature request's event log names the file of each event
+            Sql("INSERT INTO SIGNREQUEST_MASTER (TOKENID, USERID, CREATED_DATE, STATUS) VALUES ('TK5001', 'UR0001', GETDATE(), 1)");
+            Sql("INSERT INTO SIGNREQUEST_FILEINFO (TOKENID, FILEID, FILENAME) VALUES ('TK5001', 'FL00000001', 'pact50.pdf')");
+            Sql("INSERT INTO SIGNREQUEST_HISTORY (TOKENID, FILEID, ACTIVITY, ACTIVITYDATE) VALUES ('TK5001', 'FL00000001', 'Viewed', GETDATE())");
+            Assert.Matches("<th>No.</th><th>File</th>[\\s\\S]*<td data-field=\"FILENAME\">pact50.pdf</td>", Get("SignReqSummary.aspx?tokenid=TK5001"));
         }
 
         [Fact]
