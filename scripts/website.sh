@@ -48,6 +48,7 @@ mkdir -p "$site/SignRequest" && cp "$src"/SignRequest/*.aspx "$src"/SignRequest/
 ln -s ../Upload "$site/SignRequest/Upload"   # the signing (Main.sign_document) writes to "Upload" beside the page that calls it
 mkdir -p "$site/web_Digi_Sign" && cp "$src"/web_Digi_Sign/*.aspx "$site/web_Digi_Sign/"
 cp -r "$src/App_Themes" "$src/images" "$src/css" "$src/js" "$site/"
+ln -s images "$site/Images"   # the pages name the folder in both cases (Images\Search\..., images/...)
 # the installer's part: it records that it made the site (InstallbyUs, read by 017's service grid)
 if [ -n "$kept" ]; then mv "$kept" "$site/Web.config"; else sed -i 's|<appSettings>|<appSettings>\n    <add key="InstallbyUs" value="True" />|' "$site/Web.config"; fi
 sed -i "s/Data Source=127.0.0.1,[0-9]*;/Data Source=127.0.0.1,${SQLSTANDIN_PORT:-14333};/; s/Initial Catalog=DVSB;/Initial Catalog=${DVSB_DB:-DVSB};/" "$site/Web.config"

@@ -63,7 +63,7 @@ namespace EvlaVia.Tests
         [Fact]
         public void TheImagesThePagesNameAreThere()
         {
-            foreach (string image in new[] { "images/Task/Blank.png", "images/Task/Attachment.png", "images/delete.png", "images/folder/1.png", "images/task/task_done.png", "images/Misc/addtofav.svg" })
+            foreach (string image in new[] { "images/Task/Blank.png", "images/Task/Attachment.png", "images/delete.png", "images/folder/1.png", "images/task/task_done.png", "images/Misc/addtofav.svg", "Images/Search/SaveSearch.png", "Images/misc/removefromfav.svg" })
                 Assert.Equal(HttpStatusCode.OK, http.GetAsync(site.Url + image).Result.StatusCode);
             const string task = "DocumentTask.aspx?TaskType=P&TID=";
             Post(task, Get(task), "TxtTaskDetails", "Call the bank 50", "DtDueDate", "2031-05-01 10:00", "RBPriority", "H", "BtnSave", "Save");
