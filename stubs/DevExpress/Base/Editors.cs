@@ -648,7 +648,7 @@ namespace DevExpress.XtraEditors
         public HyperLinkEdit()
         {
             box.ForeColor = Color.Blue; box.Font = new Font(box.Font, FontStyle.Underline); box.Cursor = Cursors.Hand; box.ReadOnly = true;
-            box.Click += (s, e) => { OnClick(e); ShowBrowser(); };
+            box.Click += (s, e) => ShowBrowser();
             box.KeyDown += (s, e) => { if (Properties.StartKey != null && e.KeyCode == Properties.StartKey.Key && e.KeyCode != Keys.None) ShowBrowser(); };
         }
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemHyperLinkEdit();

@@ -400,6 +400,9 @@ namespace DevExpress.XtraGrid.Views.Base
                 object v = e.Value;
                 if (!(d.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn) && !(d.Columns[e.ColumnIndex] is DataGridViewImageColumn))
                 { e.Value = DisplayText(GetDataSourceRowIndex(e.RowIndex), col, v); e.FormattingApplied = true; }
+                // a picture column's bytes (an image file in a varbinary column) are shown as the picture
+                else if (v is byte[] b && d.Columns[e.ColumnIndex] is DataGridViewImageColumn)
+                { try { e.Value = Image.FromStream(new System.IO.MemoryStream(b)); } catch (ArgumentException) { e.Value = null; } e.FormattingApplied = true; }
                 FormatCell(e.RowIndex, col, e.CellStyle, v);
             };
         }
