@@ -8,11 +8,6 @@ End Enum
 ''' <summary>Shows the thumbnail of a page that the post-scan thread has finished.</summary>
 Public Delegate Sub DisplayThumb(ByVal psd As frmgdpict_scanner.PostScanData)
 
-''' <summary>The dialog for a new ADR template that the scan-job dialogs keep a reference to.</summary>
-Public Class frmNewADR
-    Inherits DevExpress.XtraEditors.XtraForm
-End Class
-
 Partial Public Class frmgdpict_scanner
     ''' <summary>The Tesseract language code of the OCR language picked in the OCR menu.</summary>
     Private ocrLang As String
@@ -216,11 +211,30 @@ Partial Public Class frmgdpict_scanner
         Return If(DVImport.MainModule.IsCheckOut(strFileID), "CHECKEDOUT", "")
     End Function
 
-    ''' <summary>The ADR templates the scan job separates by (its option: template ids, comma-separated).</summary>
+    ''' <summary>
+    ''' The ADR templates the scan job separates by (its option: template ids, comma-separated, then "&lt;" and the
+    ''' match percentage): each one's page image (ADR.ADRFILE) becomes a template of the imaging object, whose ids the
+    ''' scan's matching compares (arrAdrTmplt); the percentage is ADRPercent.
+    ''' </summary>
     Private Sub SetAdrtemplate()
+        For Each t As Integer In arrAdrTmplt
+            oGdPictureImaging.ADRDeleteTemplate(t)
+        Next
         arrAdrTmplt.Clear()
-        For Each s As String In CStr(strFlSepOption & "").Split(","c)
-            If IsNumeric(s) Then arrAdrTmplt.Add(CInt(s))
+        Dim opt() As String = CStr(strFlSepOption & "").Split("<"c)
+        If opt.Length > 1 AndAlso IsNumeric(opt(1)) Then ADRPercent = CDbl(opt(1))
+        For Each adrid As String In opt(0).Split(","c)
+            Using cmd As New SqlClient.SqlCommand("SELECT ADRFILE FROM ADR WHERE ADRID=@ADRID", objdb.sqlcon)
+                cmd.Parameters.AddWithValue("@ADRID", adrid.Trim)
+                Dim data As Object = cmd.ExecuteScalar()
+                If Not TypeOf data Is Byte() Then Continue For
+                Dim img As Integer = oGdPictureImaging.CreateGdPictureImageFromByteArray(CType(data, Byte()))
+                If img = 0 Then Continue For
+                Dim t As Integer = oGdPictureImaging.ADRCreateTemplateEmpty()
+                oGdPictureImaging.ADRAddGdPictureImageToTemplate(t, img)
+                oGdPictureImaging.ReleaseGdPictureImage(img)
+                arrAdrTmplt.Add(t)
+            End Using
         Next
     End Sub
 
@@ -275,23 +289,19 @@ Partial Public Class frmgdpict_scanner
 End Class
 
 Partial Public Class frmgdpict_scanner
-    ''' <summary>The scan jobs (SCAN_SETTING) into dsScan_Setting: DTSCANSETTING keyed by SCAN_SETTING_ID, and the job's barcode tables.</summary>
+    ''' <summary>
+    ''' The scan jobs (SCAN_SETTING) into dsScan_Setting: DTSCANSETTING keyed by SCAN_SETTING_ID, then the jobs' advanced
+    ''' barcodes (DTSCAN_BARCODE, with the names the scan's readers give its columns: SCAN_SETT_ID, BARCODE "BarcodeN",
+    ''' ID_MAPPEDPROPERTIES the index that takes a part of it) and the indexes barcodes fill (DTSCAN_BARCODEMAP).
+    ''' </summary>
     Private Sub FillScanJobs()
         Dim ds As New DataSet
         objdb.cmdDataset("SELECT * FROM SCAN_SETTING ORDER BY SCANSETTINGNAME", ds, "DTSCANSETTING")
         ds.Tables("DTSCANSETTING").PrimaryKey = New DataColumn() {ds.Tables("DTSCANSETTING").Columns("SCAN_SETTING_ID")}
-        ' the job's barcodes and the barcode values mapped to profile properties, as the scan-job dialog fills them
-        For Each t As String() In {New String() {"DTSCAN_BARCODE", "SCAN_SETTING_ID", "BARCODEID", "BARCODENAME", "DATATYPE", "RULE"},
-                                   New String() {"DTSCAN_BARCODEMAP", "SCANSETTINGID", "PROFILEID", "PROPERTYID", "BARCODE_VALUES", "PASSON", "MAPPEDID"}}
-            If dsScan_Setting.Tables.Contains(t(0)) Then
-                ds.Merge(dsScan_Setting.Tables(t(0)))
-            Else
-                Dim dt As DataTable = ds.Tables.Add(t(0))
-                For Each c As String In t.Skip(1)
-                    dt.Columns.Add(c)
-                Next
-            End If
-        Next
+        objdb.cmdDataset("SELECT B.SCAN_SETTING_ID, B.BARCODEID, B.BARCODENAME, B.DATATYPE, B.[RULE], B.SCAN_SETTING_ID AS SCAN_SETT_ID, 'Barcode' + CONVERT(VARCHAR(10), B.BARCODEID) AS BARCODE, " &
+                         "(SELECT MIN(M.PROPERTYID) FROM SCAN_BARCODEMAP M WHERE M.SCANSETTINGID = B.SCAN_SETTING_ID AND M.BARCODE_VALUES LIKE 'Barcode' + CONVERT(VARCHAR(10), B.BARCODEID) + '[_]%') AS ID_MAPPEDPROPERTIES " &
+                         "FROM SCAN_BARCODE B ORDER BY B.SCAN_SETTING_ID, B.BARCODEID", ds, "DTSCAN_BARCODE")
+        objdb.cmdDataset("SELECT SCANSETTINGID, PROFILEID, PROPERTYID, BARCODE_VALUES, PASSON, MAPPEDID FROM SCAN_BARCODEMAP ORDER BY SCANSETTINGID, MAPPEDID", ds, "DTSCAN_BARCODEMAP")
         dsScan_Setting = ds
     End Sub
 

@@ -328,6 +328,7 @@ Partial Public Class frmScanJobs
             spncontrast.EditValue = 0
             spnBatBlnkPg.EditValue = 0
             spnPgs.EditValue = 1
+            SpnADR.EditValue = 80
             popADR.EditValue = ""
             popBarcode.EditValue = ""
             chkautodeskew.Checked = False

@@ -443,14 +443,11 @@ Partial Public Class frmScanJobs
                     HlinkAdd.Enabled = True
                     SpnADR.Enabled = True
                 End If
-                ' Rows loaded without images are dropped and the table is reloaded with
-                ' thumbnails. The table is cleared first because filltableadr_withThumbnail only
-                ' appends.
-                If dtADR.Rows.Count > 0 Then
-                    If dtADR.Rows(0).Item("ADRIMG") Is DBNull.Value Then
-                        dtADR.Rows.Clear()
-                        filltableadr_withThumbnail()
-                    End If
+                ' An empty table, or rows loaded without images, is (re)loaded with thumbnails.
+                ' The table is cleared first because filltableadr_withThumbnail only appends.
+                If dtADR.Rows.Count = 0 OrElse dtADR.Rows(0).Item("ADRIMG") Is DBNull.Value Then
+                    dtADR.Rows.Clear()
+                    filltableadr_withThumbnail()
                 End If
 
                 If scanid <> "-1" Then

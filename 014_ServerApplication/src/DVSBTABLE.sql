@@ -2387,3 +2387,33 @@ CREATE TABLE SIGNREQHISTORY_RECIPIENT (
     LASTACTIVITYDATE DATETIME NULL
 )
 GO
+-- 013 SylaLin: the ADR templates, pages that start a document (frmNewADR adds them; the scan-job dialog lists them by
+-- ADRTHUMBNAIL, a 170x220 picture; the scan matches each page against the job's templates' ADRFILE, the page image).
+CREATE TABLE ADR (
+    ADRID CHAR(6) NOT NULL PRIMARY KEY,
+    ADRNAME NVARCHAR(255) NULL,
+    ADRFILE VARBINARY(MAX) NULL,
+    ADRTHUMBNAIL VARBINARY(MAX) NULL
+)
+GO
+-- 013 SylaLin: a scan job's advanced barcodes (ADDSCANSETTING/UPDATESCANSETTING): each barcode's name, data type and
+-- value rule; BARCODEID is its place in the job's list (N of "BarcodeN").
+CREATE TABLE SCAN_BARCODE (
+    SCAN_SETTING_ID VARCHAR(10) NOT NULL,
+    BARCODEID INT NOT NULL,
+    BARCODENAME NVARCHAR(255) NULL,
+    DATATYPE NVARCHAR(50) NULL,
+    [RULE] NVARCHAR(MAX) NULL
+)
+GO
+-- 013 SylaLin: the profile indexes a scan job fills from barcodes: BARCODE_VALUES "BarcodeN" or "BarcodeN_K" (part K
+-- of the value), PASSON True when the value is kept for the following documents.
+CREATE TABLE SCAN_BARCODEMAP (
+    SCANSETTINGID VARCHAR(10) NOT NULL,
+    PROFILEID VARCHAR(10) NULL,
+    PROPERTYID VARCHAR(10) NOT NULL,
+    BARCODE_VALUES NVARCHAR(255) NULL,
+    PASSON NVARCHAR(10) NULL,
+    MAPPEDID INT NOT NULL
+)
+GO

@@ -1,5 +1,6 @@
 // Stand-in for GdPicture.NET 10's barcode readers (1D, QR, Data Matrix, PDF417) and document
-// recognition: the barcodes are read by ZXing.Net. Results are numbered from 1 as in the library.
+// recognition (ADR templates, by a plain comparison of the pictures): the barcodes are read by ZXing.Net.
+// Results are numbered from 1 as in the library.
 // 1D kinds that ZXing.Net has no reader for (Industrial, Inverted, IATA, Matrix and DataLogic 2 of 5,
 // BCD Matrix) are not found.
 using System;
@@ -128,10 +129,65 @@ namespace GdPicture10
         public int BarcodePDF417ReaderGetBarcodeY1(int index) { return At(foundPDF417, index, b => b.Y1); }
         public void BarcodePDF417ReaderClear() { foundPDF417.Clear(); }
 
-        // ---- document recognition ----
-        // No recognition template is ever added through the stand-in, so no template is closer than
-        // another: 0 (none) with no confidence.
-        public int ADRGetCloserTemplateForGdPictureImage(int imageID) { Img(imageID); return 0; }
-        public double ADRGetLastConfidenceFromTemplate(int templateID) { return 0; }
+        // ---- document recognition (ADR) ----
+        // A template keeps each of its pages as a grid of 32x32 mean grey levels. A page's confidence for a template is
+        // the correlation of its grid with the template's closest page, 0-100 (100: the same picture); the closer
+        // template is the one of highest confidence, 0 when there is none.
+        private const int AdrGrid = 32;
+        private readonly Dictionary<int, List<double[]>> adrTemplates = new Dictionary<int, List<double[]>>();
+        private readonly Dictionary<int, double> adrConfidence = new Dictionary<int, double>();
+        private int adrLastID;
+
+        public int ADRCreateTemplateEmpty()
+        {
+            adrTemplates[++adrLastID] = new List<double[]>();
+            Set(GdPictureStatus.OK);
+            return adrLastID;
+        }
+
+        public GdPictureStatus ADRAddGdPictureImageToTemplate(int templateID, int imageID)
+        {
+            var s = Img(imageID); if (s == null) return stat;
+            if (!adrTemplates.TryGetValue(templateID, out var pages)) return Set(GdPictureStatus.InvalidParameter);
+            pages.Add(AdrGreyGrid(s.Current));
+            return Set(GdPictureStatus.OK);
+        }
+
+        public bool ADRDeleteTemplate(int templateID) { adrConfidence.Remove(templateID); return adrTemplates.Remove(templateID); }
+
+        public int ADRGetCloserTemplateForGdPictureImage(int imageID)
+        {
+            adrConfidence.Clear();
+            var s = Img(imageID); if (s == null) return 0;
+            var grid = AdrGreyGrid(s.Current);
+            int closer = 0; double best = -1;
+            foreach (var t in adrTemplates)
+            {
+                double c = t.Value.Count == 0 ? 0 : t.Value.Max(p => AdrConfidence(grid, p));
+                adrConfidence[t.Key] = c;
+                if (c > best) { best = c; closer = t.Key; }
+            }
+            return closer;
+        }
+
+        public double ADRGetLastConfidenceFromTemplate(int templateID) { return adrConfidence.TryGetValue(templateID, out var c) ? c : 0; }
+
+        private static double[] AdrGreyGrid(Bitmap bmp)
+        {
+            var sum = new double[AdrGrid * AdrGrid]; var n = new int[AdrGrid * AdrGrid];
+            int w = bmp.Width, h = bmp.Height;
+            ForEachPixel(bmp, (x, y, c) => { int i = y * AdrGrid / h * AdrGrid + x * AdrGrid / w; sum[i] += Lum(c); n[i]++; return true; });
+            for (int i = 0; i < sum.Length; i++) sum[i] = n[i] == 0 ? 255 : sum[i] / n[i];
+            return sum;
+        }
+
+        private static double AdrConfidence(double[] a, double[] b)
+        {
+            double ma = a.Average(), mb = b.Average(), cov = 0, va = 0, vb = 0;
+            for (int i = 0; i < a.Length; i++) { cov += (a[i] - ma) * (b[i] - mb); va += (a[i] - ma) * (a[i] - ma); vb += (b[i] - mb) * (b[i] - mb); }
+            // an even page (blank) is only like another even page of the same grey
+            if (va < 1e-9 || vb < 1e-9) return va < 1e-9 && vb < 1e-9 && Math.Abs(ma - mb) < 1 ? 100 : 0;
+            return Math.Max(0, cov / Math.Sqrt(va * vb)) * 100;
+        }
     }
 }
