@@ -11,6 +11,8 @@ Partial Public Class frmScanJobs
             If drw Is Nothing Then Exit Sub
             Dim sid As String = drw("SCAN_SETTING_ID").ToString
             objdb.cmdExecuteNonQuery("DELETE FROM SCAN_SETTING WHERE SCAN_SETTING_ID=@SID", New ArrayList From {"SID"}, New ArrayList From {sid})
+            objdb.cmdExecuteNonQuery("DELETE FROM SCAN_BARCODE WHERE SCAN_SETTING_ID=@SID", New ArrayList From {"SID"}, New ArrayList From {sid})
+            objdb.cmdExecuteNonQuery("DELETE FROM SCAN_BARCODEMAP WHERE SCANSETTINGID=@SID", New ArrayList From {"SID"}, New ArrayList From {sid})
             For Each r As DataRow In dtscan_barcode.Select("SCAN_SETTING_ID='" & sid.Replace("'", "''") & "'")
                 dtscan_barcode.Rows.Remove(r)
             Next
