@@ -74,9 +74,7 @@ Partial Public Class frmScanJobs
                 ' chosen as the source.
                 If MainModule.blnshowbarcode = True And chkAdvBarcd.Checked = True Then
                     Dim ardtbarcodemap() As DataRow = dtscan_barcode.Select("SCAN_SETTING_ID='" & scanid & "'")
-                    ' Max throws on an empty barcode table, and the exception goes to the catch
-                    ' below.
-                    Dim maxbarcodeid As Integer = dtscan_barcode.AsEnumerable().Select(Function(n) CInt(n("BARCODEID"))).Max()
+                    Dim maxbarcodeid As Integer = dtscan_barcode.AsEnumerable().Select(Function(n) CInt(n("BARCODEID"))).DefaultIfEmpty(0).Max()
                     For Each drw As DataRow In ardtbarcodemap
                         Dim drneww As DataRow = dtscan_barcode.NewRow
                         ' "-1" marks these copied barcode rows as belonging to the unsaved new
