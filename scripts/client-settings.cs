@@ -14,7 +14,7 @@ key.SetValue("LIn", "True");   // signed in: the add-ins ask for it (and a runni
 // (client mode) asks for these.
 foreach (var n in new[] { "SQLINSTANCENAME:SQLInstanceName", "DBNAME:DBName", "DBPWD:DBpwd" })
     key.SetValue(n.Split(':')[1], key.GetValue(n.Split(':')[0]));
-key.SetValue("shortcut", "DV");   // the repository dialog's side bar, as the client's first start leaves it
+key.SetValue("shortcut", "DV@MW@RECENT@SEARCH@SAVESEARCH");   // the repository dialog's side bar: every entry it knows
 key.Close();
 System.Console.WriteLine("client settings set: SYSLG=UR0001 SQLINSTANCENAME=127.0.0.1," + port + " DBNAME=" + db);
 // The user's working folder (user setting DVPath, ending with a separator): the scanning station keeps its scanned

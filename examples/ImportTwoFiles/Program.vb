@@ -7,7 +7,8 @@ Imports Microsoft.Win32
 ' session start, then clsIPC.MessageParse("SENDTODVSB?file?file"), which opens the import dialog with the files. The
 ' user's part in the dialog is done here: preview the first file, pick the repository folder "Imports" (made at the
 ' top of the repository when missing) in the repository dialog, pick a profile, Import. Then the folder's
-' documents as the database lists them. Pictures of the two dialogs are saved beside the files.
+' documents as the database lists them. Pictures of the two dialogs (the import dialog without and with
+' its preview) are saved beside the files.
 ' Usage: ImportTwoFiles.exe file1 file2
 Module Program
     Private strFolderID As String
@@ -37,6 +38,16 @@ Module Program
         tmr.Stop()
     End Sub
 
+    ' The screen with the dialog on it.
+    Private Sub Picture(ByVal file As String)
+        Application.DoEvents()
+        Dim r As Rectangle = Screen.PrimaryScreen.Bounds
+        Using bmp As New Bitmap(r.Width, r.Height), g As Graphics = Graphics.FromImage(bmp)
+            g.CopyFromScreen(r.Location, Point.Empty, r.Size)
+            bmp.Save(file, Imaging.ImageFormat.Png)
+        End Using
+    End Sub
+
     ' The user's part in the dialogs this run opens.
     Private Sub UserPart(ByVal strPictureDir As String)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
@@ -50,12 +61,9 @@ Module Program
                 f.BeginInvoke(New Action(Sub()
                                              Console.WriteLine("Import dialog: " & String.Join(", ", dlg.dsTree.Tables("SOURCE").Rows.Cast(Of DataRow).Select(Function(r) r("NAME").ToString)))
                                              dlg.trvAdd.FocusedNode = dlg.trvAdd.Nodes(0)
+                                             Picture(Path.Combine(strPictureDir, "import-dialog.png"))
                                              CType(dlg.Controls.Find("btnPreview", True)(0), Button).PerformClick()
-                                             Application.DoEvents()
-                                             Using bmp As New Bitmap(dlg.Width, dlg.Height), g As Graphics = Graphics.FromImage(bmp)
-                                                 g.CopyFromScreen(dlg.Location, Point.Empty, dlg.Size)
-                                                 bmp.Save(Path.Combine(strPictureDir, "import-dialog.png"), Imaging.ImageFormat.Png)
-                                             End Using
+                                             Picture(Path.Combine(strPictureDir, "import-dialog-preview.png"))
                                              dlg.cmdPath.PerformClick(dlg.cmdPath.Properties.Buttons(0))
                                              VaultPick.PickProfile(dlg)
                                              dlg.cmdImport.PerformClick()
