@@ -84,6 +84,38 @@ Partial Public Class Search
         End Select
     End Function
 
+    ' A date test on column: IN a period of the date lists (this month, last year ...), WITHIN the last n days, or one
+    ' comparison with a date; a period the lists offer as "empty" asks for no value.
+    Private Shared Function DateTest(ByVal column As String, ByVal criteria As String, ByVal value As String) As String
+        Dim d As Date = Today, wk As Date = Today.AddDays(-Today.DayOfWeek), mo As New Date(Today.Year, Today.Month, 1)
+        Dim dtFrom As Date, dtTo As Date
+        Select Case (criteria & "").Trim.ToUpperInvariant
+            Case "WITHIN" : dtFrom = d.AddDays(-Val(value)) : dtTo = d
+            Case "IN"
+                Select Case (value & "").Trim.ToUpperInvariant
+                    Case "TODAY" : dtFrom = d : dtTo = d
+                    Case "TOMORROW" : dtFrom = d.AddDays(1) : dtTo = dtFrom
+                    Case "YESTERDAY" : dtFrom = d.AddDays(-1) : dtTo = dtFrom
+                    Case "THISWEEK" : dtFrom = wk : dtTo = wk.AddDays(6)
+                    Case "LASTWEEK" : dtFrom = wk.AddDays(-7) : dtTo = wk.AddDays(-1)
+                    Case "NEXTWEEK" : dtFrom = wk.AddDays(7) : dtTo = wk.AddDays(13)
+                    Case "THISMONTH" : dtFrom = mo : dtTo = mo.AddMonths(1).AddDays(-1)
+                    Case "LASTMONTH" : dtFrom = mo.AddMonths(-1) : dtTo = mo.AddDays(-1)
+                    Case "NEXTMONTH" : dtFrom = mo.AddMonths(1) : dtTo = mo.AddMonths(2).AddDays(-1)
+                    Case "LAST3MONTHS" : dtFrom = d.AddMonths(-3) : dtTo = d
+                    Case "NEXT3MONTHS" : dtFrom = d : dtTo = d.AddMonths(3)
+                    Case "LAST6MONTHS" : dtFrom = d.AddMonths(-6) : dtTo = d
+                    Case "NEXT6MONTHS" : dtFrom = d : dtTo = d.AddMonths(6)
+                    Case "THISYEAR" : dtFrom = New Date(d.Year, 1, 1) : dtTo = New Date(d.Year, 12, 31)
+                    Case "LASTYEAR" : dtFrom = New Date(d.Year - 1, 1, 1) : dtTo = New Date(d.Year - 1, 12, 31)
+                    Case "NEXTYEAR" : dtFrom = New Date(d.Year + 1, 1, 1) : dtTo = New Date(d.Year + 1, 12, 31)
+                    Case Else : Return "ISNULL(" & column & ",'')=''"
+                End Select
+            Case Else : Return "CONVERT(DATE," & column & ") " & DateOp(criteria) & " CONVERT(DATE," & Lit(value) & ")"
+        End Select
+        Return "CONVERT(DATE," & column & ") BETWEEN CONVERT(DATE," & Lit(dtFrom.ToString("yyyy-MM-dd")) & ") AND CONVERT(DATE," & Lit(dtTo.ToString("yyyy-MM-dd")) & ")"
+    End Function
+
     ''' <summary>
     ''' Builds the file and folder conditions from the search text and the other criteria, and from
     ''' them the two statements that fill #MYTABLESEARCH.
@@ -123,6 +155,8 @@ Partial Public Class Search
         If strSearchFolderQuery = "" AndAlso (FROM_DT <> "" OrElse DAYS > 0 OrElse FLAGNAME <> "" OrElse SPROFILE = "1" OrElse CHECKEDBY <> "" OrElse OWNERID <> "") Then strSearchFolderQuery = "(1=1)"
 
         strContentSearchQuery = ""
+        ' the search panel's "Text inside files" (PS_TEXTINFILE) is the text looked for in the documents when given
+        If SCONT = "Y" AndAlso PS_TEXTINFILE.Trim <> "" Then strContentSearch = PS_TEXTINFILE.Trim
         If SCONT = "Y" AndAlso strContentSearch <> "" Then
             strContentSearchQuery = "CONTAINS(F.DOCUMENT, " & Lit(strContentSearch) & ")"
             strSearchFileText = If(strSearchFileText = "" Or strSearchFileText = "(1=1)", strContentSearchQuery, "(" & strSearchFileText & " OR " & strContentSearchQuery & ")")
@@ -131,12 +165,12 @@ Partial Public Class Search
         Dim strFileDate As String = "F.FILEMODIFIEDDATE", strFolderDate As String = "F.FOLDERMODIFIEDDATE"
         If FILEMODE.ToUpperInvariant.Contains("CREATED") Then strFileDate = "F.FILECREATEDDATE" : strFolderDate = "F.FOLDERCREATEDATE"
         If PS_CRDTCRITERIA <> "" AndAlso PS_CRDTVALUE <> "" Then
-            lstFilter.Add("CONVERT(DATE,F.FILECREATEDDATE) " & DateOp(PS_CRDTCRITERIA) & " CONVERT(DATE," & Lit(PS_CRDTVALUE) & ")")
-            lstFldFilter.Add("CONVERT(DATE,F.FOLDERCREATEDATE) " & DateOp(PS_CRDTCRITERIA) & " CONVERT(DATE," & Lit(PS_CRDTVALUE) & ")")
+            lstFilter.Add(DateTest("F.FILECREATEDDATE", PS_CRDTCRITERIA, PS_CRDTVALUE))
+            lstFldFilter.Add(DateTest("F.FOLDERCREATEDATE", PS_CRDTCRITERIA, PS_CRDTVALUE))
         End If
         If PS_MDDTCRITERIA <> "" AndAlso PS_MDDTVALUE <> "" Then
-            lstFilter.Add("CONVERT(DATE,F.FILEMODIFIEDDATE) " & DateOp(PS_MDDTCRITERIA) & " CONVERT(DATE," & Lit(PS_MDDTVALUE) & ")")
-            lstFldFilter.Add("CONVERT(DATE,F.FOLDERMODIFIEDDATE) " & DateOp(PS_MDDTCRITERIA) & " CONVERT(DATE," & Lit(PS_MDDTVALUE) & ")")
+            lstFilter.Add(DateTest("F.FILEMODIFIEDDATE", PS_MDDTCRITERIA, PS_MDDTVALUE))
+            lstFldFilter.Add(DateTest("F.FOLDERMODIFIEDDATE", PS_MDDTCRITERIA, PS_MDDTVALUE))
         ElseIf PS_CRDTCRITERIA = "" AndAlso DAYS > 0 Then
             lstFilter.Add(strFileDate & " >= DATEADD(DAY," & -DAYS & ",GETDATE())")
             lstFldFilter.Add(strFolderDate & " >= DATEADD(DAY," & -DAYS & ",GETDATE())")
@@ -202,7 +236,7 @@ Partial Public Class Search
                 Select Case strCrit
                     Case "CONTAINS" : strTest = "P.PROPERTYVALUE LIKE " & Lit("%" & sp.PropertyValue & "%")
                     Case "IS", "=", "EQUAL" : strTest = "P.PROPERTYVALUE=" & Lit(sp.PropertyValue)
-                    Case Else : strTest = "CONVERT(DATE,P.PROPERTYVALUE) " & DateOp(strCrit) & " CONVERT(DATE," & Lit(sp.PropertyValue) & ")"
+                    Case Else : strTest = DateTest("P.PROPERTYVALUE", strCrit, sp.PropertyValue)
                 End Select
                 strOne &= " AND EXISTS (SELECT 1 FROM " & table & " P WHERE P." & key & "=F." & key & " AND P.PROPERTYID=" & Lit(sp.Propertyid) & " AND " & strTest & ")"
             End If

@@ -142,6 +142,77 @@ Public Class OpenVaultTests
         f.Dispose()
     End Sub
 
+    Private Shared Function Grid(ByVal f As Form, ByVal name As String) As DevExpress.XtraGrid.GridControl
+        Return Find(Of DevExpress.XtraGrid.GridControl)(f, name)
+    End Function
+
+    ' The search panel with the profile chosen; the grid's editor for the index row propertyId, opened.
+    Private Shared Function IndexEditor(ByVal f As Form, ByVal profileId As String, ByVal propertyId As String) As Control
+        Nav(f, "SEARCH")
+        Find(Of DevExpress.XtraEditors.LookUpEdit)(f, "lkpProfile").EditValue = profileId
+        Dim view As DevExpress.XtraGrid.Views.Grid.GridView = CType(Grid(f, "gdProfile").MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+        view.FocusedRowHandle = CType(Grid(f, "gdProfile").DataSource, DataTable).Rows.IndexOf(CType(Grid(f, "gdProfile").DataSource, DataTable).Select("PROPERTYID='" & propertyId & "'")(0))
+        view.FocusedColumn = view.Columns("PROPERTYVALUE")
+        view.ShowEditor()
+        Application.DoEvents()
+        Return view.ActiveEditor
+    End Function
+
+    <Fact>
+    Public Sub FindsByContent()
+        Dim f As frmOpenvault = Open("ONLYFILES")
+        Nav(f, "SEARCH")
+        CType(Grid(f, "gdContentSearch").DataSource, DataTable).Select("ID='DV0004'")(0)("VALUE") = "quarterly"
+        f.btnOk.PerformClick()
+        Assert.Equal({"march.pdf"}, Items(f))
+        f.Dispose()
+    End Sub
+
+    ' The date index "Received" in this month (the date popup's period), then the result picked as a folder is picked.
+    <Fact>
+    Public Sub FindsByAnIndexDateRangeAndPicksTheResult()
+        Dim f As frmOpenvault = Open("ONLYFILES")
+        Dim popup As DevExpress.XtraEditors.PopupContainerEdit = CType(IndexEditor(f, "PR0001", "PP0001"), DevExpress.XtraEditors.PopupContainerEdit)
+        popup.ShowPopup()
+        Dim pnl As Control = popup.Properties.PopupControl
+        CType(pnl.Controls(0), DevExpress.XtraEditors.LookUpEdit).EditValue = "IN"
+        CType(pnl.Controls(2), DevExpress.XtraEditors.LookUpEdit).EditValue = "THISMONTH"
+        popup.ClosePopup()
+        f.btnOk.PerformClick()
+        Assert.Equal({"march.pdf"}, Items(f))
+        Pick(f, "march.pdf")
+        f.btnOk.PerformClick()
+        Assert.Equal(DialogResult.OK, f.DialogResult)
+        Assert.EndsWith("\FL00000001", CStr(f.arrIDPath(0)))
+        f.Dispose()
+    End Sub
+
+    ' The user/group index "Owner" of the profile "Contract": bob picked in its lookup.
+    <Fact>
+    Public Sub FindsByOwner()
+        Dim f As frmOpenvault = Open("ONLYFILES")
+        Dim lookup As DevExpress.XtraEditors.GridLookUpEdit = CType(IndexEditor(f, "PR0002", "PP0002"), DevExpress.XtraEditors.GridLookUpEdit)
+        lookup.EditValue = "UR0002"
+        CType(Grid(f, "gdProfile").MainView, DevExpress.XtraGrid.Views.Grid.GridView).CloseEditor()
+        f.btnOk.PerformClick()
+        Assert.Equal({"may.pdf"}, Items(f))
+        f.Dispose()
+    End Sub
+
+    ' A search saved as the web client saves it (ADDSAVESEARCH, criteria not shown), run by a double-click in Saved Search.
+    <Fact>
+    Public Sub RunsASavedSearchOnDoubleClick()
+        SqlServerFixture.Scalar("EXEC ADDSAVESEARCH @SSNAME=@p0, @CONDFLG='0', @SFNAME='N', @SDESC='N', @SCONT='Y', @SVERSION='N', @SNOTE='N', @SPATH='MELRANEX', @SPROFILE='0', @SFOLDERFILE=1, @SOWNER='UR0002', @SECURITY='1', @TYPEOFSEARCH='2', @SHOWCRITERIA='N', @SRCH_IN_CURNT_FOLDER=0, @ARCHIVED=0, @PS_TEXTINFILE=@p1",
+                                "Quarterly", "quarterly")
+        Dim f As frmOpenvault = Open("ONLYFILES")
+        Nav(f, "SAVESEARCH")
+        Dim view As DevExpress.XtraGrid.Views.Grid.GridView = CType(Grid(f, "gdSaveSearch").MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+        view.FocusedRowHandle = CType(Grid(f, "gdSaveSearch").DataSource, DataTable).Rows.IndexOf(CType(Grid(f, "gdSaveSearch").DataSource, DataTable).Select("SSNAME='Quarterly'")(0))
+        Handler(f, "gvSaveSearch_DoubleClick")
+        Assert.Equal({"march.pdf"}, Items(f))
+        f.Dispose()
+    End Sub
+
     <Fact>
     Public Sub MyWorkspaceListsFavouritesAndRecentFiles()
         Dim f As frmOpenvault = Open("RELATION")
@@ -184,6 +255,21 @@ Partial Public NotInheritable Class SqlServerFixture
             "INSERT INTO CONTAINER (FILEID,FILENAME,FILEDESC,FOLDERID,OWNERID,SECURITYID,FILESIZE,FILECREATEDDATE,FILEACCESSEDDATE,FILEMODIFIEDDATE) VALUES ('FL00000001','march.pdf','March','FD00000002','UR0002','SE00000001',4096,GETDATE(),GETDATE(),GETDATE())",
             "INSERT INTO SECURITYTEMPLATE (SECURITYID,USERID,URIGHTS) VALUES ('SE00000001','UR0002','YYYNNNNNNNNN')",
             "INSERT INTO MYWORKSPACEDOCS (USERID,FFID,FFNAME,EVENTCODE,EVENTDATE,ORDERNO) VALUES ('UR0002','FD00000002','Invoices',1,GETDATE(),1)",
+            "UPDATE CONTAINER SET PROFID='PR0001', DOCUMENT=CAST('quarterly figures' AS VARBINARY(MAX)) WHERE FILEID='FL00000001'",
+            "INSERT INTO CONTAINER (FILEID,FILENAME,FOLDERID,OWNERID,SECURITYID,FILESIZE,FILECREATEDDATE,FILEMODIFIEDDATE,PROFID,DOCUMENT) VALUES ('FL00000002','april.pdf','FD00000002','UR0001','SE00000001',4096,GETDATE(),GETDATE(),'PR0001',CAST('monthly figures' AS VARBINARY(MAX)))",
+            "INSERT INTO CONTAINER (FILEID,FILENAME,FOLDERID,OWNERID,SECURITYID,FILESIZE,FILECREATEDDATE,FILEMODIFIEDDATE,PROFID) VALUES ('FL00000003','may.pdf','FD00000002','UR0001','SE00000001',4096,GETDATE(),GETDATE(),'PR0002')",
+            "INSERT INTO CONTAINER (FILEID,FILENAME,FOLDERID,OWNERID,SECURITYID,FILESIZE,FILECREATEDDATE,FILEMODIFIEDDATE,PROFID) VALUES ('FL00000004','june.pdf','FD00000002','UR0001','SE00000001',4096,GETDATE(),GETDATE(),'PR0002')",
+            "INSERT INTO PROFILE (PROFILEID,PROFILENAME) VALUES ('PR0001','Invoice')",
+            "INSERT INTO PROFILE (PROFILEID,PROFILENAME) VALUES ('PR0002','Contract')",
+            "INSERT INTO PROPERTIES (PROPERTYID,PROPERTYNAME,DATATYPE) VALUES ('PP0001','Received','DATE')",
+            "INSERT INTO PROPERTIES (PROPERTYID,PROPERTYNAME,DATATYPE) VALUES ('PP0002','Owner','USERGROUP')",
+            "INSERT INTO PROFILEPROPERTIES (PROFILEID,PROPERTYID,SEQUENCE) VALUES ('PR0001','PP0001',1)",
+            "INSERT INTO PROFILEPROPERTIES (PROFILEID,PROPERTYID,SEQUENCE) VALUES ('PR0002','PP0002',1)",
+            "INSERT INTO EXT_PROFILE_DETAIL (ID,PROFILEID,PROPERTYIDS,DEPENDENTON,QUERY) VALUES (1,'PR0002','PP0002','','SELECT USERID FROM USERMASTER')",
+            "INSERT INTO FILEPROPERTIES (FILEID,PROPERTYID,PROPERTYVALUE) VALUES ('FL00000001','PP0001',CONVERT(VARCHAR(10),GETDATE(),120))",
+            "INSERT INTO FILEPROPERTIES (FILEID,PROPERTYID,PROPERTYVALUE) VALUES ('FL00000002','PP0001',CONVERT(VARCHAR(10),DATEADD(DAY,-400,GETDATE()),120))",
+            "INSERT INTO FILEPROPERTIES (FILEID,PROPERTYID,PROPERTYVALUE) VALUES ('FL00000003','PP0002','UR0002')",
+            "INSERT INTO FILEPROPERTIES (FILEID,PROPERTYID,PROPERTYVALUE) VALUES ('FL00000004','PP0002','UR0001')",
             "INSERT INTO SAVESEARCH (SSNO,SSNAME,SPROFILE,SEARCHTEXT,SECURITY,SOWNER,TYPEOFSEARCH,SHOWCRITERIA,PS_CRDTCRITERIA,PS_CRDTVALUE,SFOLDERFILE) VALUES ('SS0002','March files','0','march','0','UR0002','2','Y','>','2020-01-01',0)"}
             Exec(c, sql)
         Next
