@@ -336,7 +336,10 @@ namespace DevExpress.XtraGrid.Views.Base
             d.CellBeginEdit += (s, e) =>
             {
                 if (GridControl?.MainViewCore != this) return; var c = new CancelEventArgs(); ShowingEditor?.Invoke(this, c); e.Cancel = c.Cancel;
-                var col = Columns.ForDgv(d.Columns[e.ColumnIndex]); var item = c.Cancel ? null : EditorFor(e.RowIndex, col, true);
+                var col = Columns.ForDgv(d.Columns[e.ColumnIndex]);
+                // a column the code made read-only after it was bound (OptionsColumn.AllowEdit/ReadOnly) opens no editor
+                if (col != null && col.ReadOnly) { e.Cancel = true; return; }
+                var item = c.Cancel ? null : EditorFor(e.RowIndex, col, true);
                 if (item == null || item is RepositoryItemCheckEdit) return;
                 e.Cancel = true; int r = e.RowIndex; d.BeginInvoke(new Action(() => ShowInplace(r, col, item)));
             };
