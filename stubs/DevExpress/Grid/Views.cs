@@ -337,8 +337,8 @@ namespace DevExpress.XtraGrid.Views.Base
             {
                 if (GridControl?.MainViewCore != this) return; var c = new CancelEventArgs(); ShowingEditor?.Invoke(this, c); e.Cancel = c.Cancel;
                 var col = Columns.ForDgv(d.Columns[e.ColumnIndex]);
-                // a column the code made read-only after it was bound (OptionsColumn.AllowEdit/ReadOnly) opens no editor
-                if (col != null && col.ReadOnly) { e.Cancel = true; return; }
+                // a column the code made uneditable after it was bound (OptionsColumn.AllowEdit) opens no editor
+                if (col != null && !col.OptionsColumn.AllowEdit) { e.Cancel = true; return; }
                 var item = c.Cancel ? null : EditorFor(e.RowIndex, col, true);
                 if (item == null || item is RepositoryItemCheckEdit) return;
                 e.Cancel = true; int r = e.RowIndex; d.BeginInvoke(new Action(() => ShowInplace(r, col, item)));
