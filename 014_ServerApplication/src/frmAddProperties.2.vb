@@ -73,6 +73,7 @@ Partial Public Class frmAddProperties
             maskid = r("MASKID").ToString
             OLDMASKID = maskid
             If maskid <> "" Then txtMask.Text = CStr(ParamTable("SELECT ISNULL(MAX(MASKNAME), '-1') FROM MASK WHERE MASKID=@P0", maskid).Rows(0)(0))
+            cmbData.SelectedIndex = 0
             Select Case r("PROPERTYFLAG").ToString
                 Case "0"
                     rdgprop.SelectedIndex = 1

@@ -484,8 +484,8 @@ Partial Public Class frmServer
     ''' left on the DVSBSA connection.
     ''' </summary>
     ''' <summary>
-    ''' Keeps the backup files whose names the backup writes: "dd-MMM-yyyy HH.mm.bak", with an
-    ''' optional "_n"/"_nn" stripe suffix.
+    ''' Keeps the backup files whose names the backups write: "dd-MMM-yyyy HH.mm.bak" (Back up now) or
+    ''' "Full Backup dd-MMM-yyyy HH.mm.bak" (the scheduled backup), with an optional "_n"/"_nn" stripe suffix.
     ''' </summary>
     Private Function RemoveInvalidFilesFromBackupLoaction(ByVal filename As Array) As ArrayList
         Dim alFileList As New ArrayList
@@ -494,7 +494,8 @@ Partial Public Class frmServer
                 Dim strfileName As String = filename(i).ToString.Split("\"c, "/"c).Last
                 If strfileName.ToUpper.EndsWith(".BAK") Then
                     Dim strLen As Integer = strfileName.Length
-                    If (strLen = 21 Or strLen = 23 Or strLen = 24) And strfileName.Split(" "c).Length - 1 = 1 And strfileName.Split("-"c).Length - 1 = 2 And strfileName.Split("."c).Length - 1 = 2 Then
+                    Dim spaceSep As Integer = strfileName.Split(" "c).Length - 1
+                    If ((strLen = 21 Or strLen = 23 Or strLen = 24) And spaceSep = 1 Or (strLen = 33 Or strLen = 35 Or strLen = 36) And spaceSep = 3) And strfileName.Split("-"c).Length - 1 = 2 And strfileName.Split("."c).Length - 1 = 2 Then
                         alFileList.Add(filename(i))
                     End If
                 End If

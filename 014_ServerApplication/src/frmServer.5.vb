@@ -116,7 +116,9 @@ Partial Public Class frmServer
                 key = DecryptString(key, CpuId, False)
                 If key IsNot Nothing AndAlso key.Length >= 25 AndAlso ValidateKeyOCR(key.Substring(0, 5), key.Substring(5, 5), key.Substring(10, 5), key.Substring(15, 5), key.Substring(20, 5)) Then Return My.Resources.frmServer_OCR_status3
             End If
-            Dim used As String = DecryptString(CStr(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("Opcnt")), "", False)
+            ' Opcnt, the OCR trial's page count, is written by setup's installer and the OCR service; unset, none is read.
+            Dim opcnt As String = CStr(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("Opcnt"))
+            Dim used As String = If(opcnt <> "", DecryptString(opcnt, "", False), Nothing)
             If used IsNot Nothing AndAlso Val(used) < 100 Then Return My.Resources.frmServer_OCR_status1
         Catch ex As Exception
             WriteLogServer(ex.ToString)

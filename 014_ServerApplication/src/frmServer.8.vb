@@ -22,7 +22,7 @@ Partial Public Class frmServer
     Private Sub FillReport(ByVal caption As String, ByVal sql As String, Optional ByVal subTitle As String = "", Optional ByVal names As ArrayList = Nothing, Optional ByVal values As ArrayList = Nothing)
         Try
             WaitCursor()
-            Dim dt As New DataTable
+            Dim dt As New DataTable("Report")
             objDB.OpenConnection()
             Using cmd As New SqlCommand(sql, objDB.sqlcon), da As New SqlDataAdapter(cmd)
                 For i As Integer = 0 To If(names Is Nothing, 0, names.Count) - 1

@@ -256,8 +256,16 @@ namespace DevExpress.XtraEditors
             else if (DropDownControl is DevExpress.Utils.Menu.DXPopupMenu dx) dx.ShowPopup(this, new Point(0, Height));
             else DropDownControl?.GetType().GetMethod("ShowPopup", new[] { typeof(Point) })?.Invoke(DropDownControl, new object[] { PointToScreen(new Point(0, Height)) });
         }
+        // Default/SplitButton: the arrow is a button of its own at the right edge; pressing it opens the drop-down.
+        bool arrowPressed;
+        protected override void OnMouseDown(MouseEventArgs e)
+        {
+            arrowPressed = DropDownControl != null && (DropDownArrowStyle == DropDownArrowStyle.Default || DropDownArrowStyle == DropDownArrowStyle.SplitButton) && e.X >= Width - 17;
+            base.OnMouseDown(e);
+        }
         protected override void OnClick(EventArgs e)
         {
+            if (arrowPressed) { arrowPressed = false; ShowDropDown(); return; }
             if (ActAsDropDown || DropDownArrowStyle == DropDownArrowStyle.Show) ShowDropDown();
             base.OnClick(e);
         }
@@ -266,6 +274,7 @@ namespace DevExpress.XtraEditors
             base.OnPaint(pe);
             if (DropDownArrowStyle == DropDownArrowStyle.Hide || DropDownControl == null) return;
             int x = Width - 10, y = Height / 2;
+            if (DropDownArrowStyle != DropDownArrowStyle.Show) pe.Graphics.DrawLine(SystemPens.ControlDark, Width - 17, 3, Width - 17, Height - 4);
             pe.Graphics.FillPolygon(SystemBrushes.ControlText, new[] { new Point(x - 4, y - 2), new Point(x + 4, y - 2), new Point(x, y + 2) });
         }
     }
