@@ -323,6 +323,8 @@ Partial Public Class frmgdpict_scanner
         If dblBlnkPg <> -1 Then spnBlnkPg.Value = CDec(dblBlnkPg)
         blnsetflnm = False
         setFilename_afterscan(dr, mode)
+        ' a job that files by profile has its profile in the property panel, as the import and Clear all leave it
+        If Not CBool(strfilling_manual) Then PropProfSim.getProfilebased_filling(strfilling_profile, False, "")
     End Sub
 
     ''' <summary>After a rename in the filing tree: the renamed folder's parent (strName) is read again.</summary>
@@ -353,7 +355,8 @@ Partial Public Class frmgdpict_scanner
             sylaLin.DocFieldName = "DOCNAME" : sylaLin.DocOrderFieldName = "ORDERID"
             sylaLin.PageOrderFieldName = "ORDERID" : sylaLin.FileNameFieldName = "FILENAME"
             sylaLin.Databind(dsscan, True)
-            PropProfSim.ObjDB = objdb
+            ' the signed-in user for the property control's rights checks and dynamic indexes, as 009's import hands it
+            PropProfSim.clear_lkpProfile(DVImport.MainModule.strUserId, JalraVex.mainmodule.ConnectionString)
             PropProfSim.createDSFl_prof()
             If dtADR.Columns.Count = 0 Then createTableADR()
             ' the size of the thumbnails the import stores with each document

@@ -176,7 +176,7 @@ Partial Public Class frmgdpict_scanner
 
             For Each ds In dr
                 drproplst = From N In PropProfSim.dsFl_Prof.Tables("PROPERTIES") _
-                                        Where N("PROFILEID") = ds("PROFILEID")
+                                        Where N("PROFILEID") = ds("PROFILEID") AndAlso N("DOCID") = ds("DOCID")
                 For Each drprop In drproplst
                     drProperty = dsFile.Tables("FILEPROPERTIES").NewRow
                     drProperty("PROFILEID") = ds("PROFILEID")

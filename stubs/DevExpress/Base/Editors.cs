@@ -86,6 +86,7 @@ namespace DevExpress.XtraEditors
         protected internal DevExpress.XtraEditors.ViewInfo.BaseEditViewInfo ViewInfo => viewInfo ?? (viewInfo = CreateViewInfo());
         public virtual object EditValue { get => editValue; set => ChangeEditValue(value, false); }
         public bool IsModified { get; set; }
+        public bool DoValidate() { var c = new CancelEventArgs(); OnValidating(c); if (!c.Cancel) OnValidated(EventArgs.Empty); return !c.Cancel; }
         static readonly ErrorProvider errors = new ErrorProvider { BlinkStyle = ErrorBlinkStyle.NeverBlink };
         string errorText = "";
         public string ErrorText { get => errorText; set { errorText = value ?? ""; errors.SetError(this, errorText); } }

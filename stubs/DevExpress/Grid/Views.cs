@@ -108,7 +108,7 @@ namespace DevExpress.XtraGrid.Views.Base
         public virtual object DataSource => list;
         public bool IsEditing => editor != null || (Dgv?.IsCurrentCellInEditMode ?? false);
         public DevExpress.XtraEditors.BaseEdit ActiveEditor => editor;
-        DevExpress.XtraEditors.BaseEdit editor; int editRow; GridColumn editCol;
+        DevExpress.XtraEditors.BaseEdit editor; int editRow; GridColumn editCol; bool closing;
         internal virtual RepositoryItem EditorFor(int h, GridColumn c, bool forEditing) => c?.ColumnEdit;
         void ShowInplace(int h, GridColumn col, RepositoryItem item)
         {
@@ -134,7 +134,9 @@ namespace DevExpress.XtraGrid.Views.Base
         }
         internal void CloseInplace(bool post)
         {
-            var ed = editor; if (ed == null) return;
+            var ed = editor; if (ed == null || closing) return;
+            // the editor validates its text (a lookup's ProcessNewValue) while it is still the active editor
+            closing = true; try { if (post) ed.DoValidate(); } finally { closing = false; }
             editor = null;
             if (post && !Equals(ed.EditValue, GetRowCellValue(editRow, editCol))) SetRowCellValue(editRow, editCol, ed.EditValue);
             ed.Parent?.Controls.Remove(ed); ed.Dispose();
