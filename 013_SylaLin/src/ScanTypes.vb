@@ -355,6 +355,8 @@ Partial Public Class frmgdpict_scanner
             sylaLin.DocFieldName = "DOCNAME" : sylaLin.DocOrderFieldName = "ORDERID"
             sylaLin.PageOrderFieldName = "ORDERID" : sylaLin.FileNameFieldName = "FILENAME"
             sylaLin.Databind(dsscan, True)
+            ' pasted copies of pages are kept in the scan folder, beside the scanned pages
+            sylaLin.ScanDocFolderName = IO.Path.GetDirectoryName(strScanFolderName)
             ' the signed-in user for the property control's rights checks and dynamic indexes, as 009's import hands it
             PropProfSim.clear_lkpProfile(DVImport.MainModule.strUserId, JalraVex.mainmodule.ConnectionString)
             PropProfSim.createDSFl_prof()
