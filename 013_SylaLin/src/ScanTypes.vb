@@ -752,7 +752,12 @@ Partial Public Class frmgdpict_scanner
                 oGdPictureImaging.SetROI(l, t, w, h)
                 ocrtext = oGdPictureImaging.OCRTesseractDoOCR(Main_image_id, If(String.IsNullOrEmpty(ocrLang), "eng", ocrLang), Application.StartupPath & "\OCR", "")
                 oGdPictureImaging.SetROI(0, 0, 0, 0)
-                If TypeOf focusedcontrol Is Control Then CType(focusedcontrol, Control).Text = ocrtext
+                ' in the index grid the text goes into the cell the user is in, as the grid's own paste puts it
+                If focusedcontrol Is PropProfSim Then
+                    PropProfSim_MouseDown(PropProfSim, Nothing)
+                ElseIf TypeOf focusedcontrol Is Control Then
+                    CType(focusedcontrol, Control).Text = ocrtext
+                End If
             ElseIf GdViewer1.MouseMode = GdPicture10.ViewerMouseMode.MouseModeAreaSelection Then
                 blnupdatingTracker = True
                 tbspnLeft.EditValue = l : tbspnTop.EditValue = t : tbspnWidth.EditValue = w : tbspnHeight.EditValue = h

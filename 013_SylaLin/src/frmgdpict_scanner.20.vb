@@ -105,7 +105,7 @@ Partial Public Class frmgdpict_scanner
             If blnZoneOCR = True Then
                 Dim gc As GridControl = Me.PropProfSim.gdProfile
                 Dim gv As GridView = gc.DefaultView
-                If gv.GetRowCellValue(gv.FocusedRowHandle, "DATATYPE") = "TEXT" Then
+                If gv.GetRowCellValue(gv.FocusedRowHandle, "DATATYPE").ToString.ToUpper(Cl_En) = "TEXT" Then
                     gv.SetFocusedRowCellValue("PROPERTYVALUE", ocrtext)
                     ocrtext = ""
                 End If
