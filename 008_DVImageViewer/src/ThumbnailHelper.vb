@@ -23,7 +23,7 @@ Public Class ThumbnailHelper
 
     ' The view a thumbnail is made for; it is part of the cache key.
     Public Enum mode As Integer
-        DocumentView = 0
+        DocumentView = 208
     End Enum
 
     Public Sub New()

@@ -515,17 +515,20 @@ Partial Public Class frmgdpict_scanner
     Private Sub tbtnDelPg_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnDelPg.ItemClick, popbtnDelpage.ItemClick
         sylaLin.DeleteSelectedPages()
         enable_Disable_Import(0)
+        TotalPagecount()
     End Sub
 
     Private Sub tbtnDeleteDoc_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnDeleteDoc.ItemClick, popDocDelete.ItemClick
         sylaLin.DeleteSelectedDocuments()
         enable_Disable_Import(0)
+        TotalPagecount()
     End Sub
 
     ''' <summary>From the focused page to the end of its document.</summary>
     Private Sub tbtnDeletetillend_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnDeletetillend.ItemClick
         sylaLin.DeletePagesTillEnd()
         enable_Disable_Import(0)
+        TotalPagecount()
     End Sub
 
     ''' <summary>The page view's first, previous, next and last page of the document shown, shown as page view shows a page.</summary>
@@ -841,6 +844,7 @@ Partial Public Class frmgdpict_scanner
         Dim ofile As DVImageViewer.DVViewer.DocDetails = CType(docs(0), DVImageViewer.DVViewer.DocDetails)
         Dim name As String = GalbeRio.ModMain.RemoveUnreadablechrs(mrusim_filename.Text.Trim)
         PropProfSim.setFiledetailsprofiledata(ofile.DocId, name, strfolderid, lkpSimSection.EditValue, GalbeRio.ModMain.RemoveUnreadablechrs(txtSimDesc.Text.Trim), "", ProfileProperty.ProfileProperty.OCRProf.FromImport, "", -1, "", getExtension, False, False, True)
+        dsscan.Tables("MASTER").Select("DOCID='" & ofile.DocId & "'")(0)("DOCNAME") = name
         sylaLin.UpdateDocumentName(ofile.DocId, name)
     End Sub
 

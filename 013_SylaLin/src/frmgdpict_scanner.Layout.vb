@@ -942,7 +942,10 @@ Partial Class frmgdpict_scanner
         pnlImport.Controls.AddRange(New Control() {Me.btnSimImport, Me.btnImportSel})
         Me.PanelLeft.Dock = DockStyle.Right
         Me.PanelLeft.Width = 320
-        Me.PanelLeft.Controls.Add(Me.trvLocation)
+        ' the folder tree's panel, which profile-based filing hides
+        Me.pnltree.Dock = DockStyle.Fill
+        Me.pnltree.Controls.Add(Me.trvLocation)
+        Me.PanelLeft.Controls.Add(Me.pnltree)
         Me.PanelLeft.Controls.Add(Me.PropProfSim)
         Me.PanelLeft.Controls.Add(pnlImport)
         Me.PanelLeft.Controls.Add(pnlFields)

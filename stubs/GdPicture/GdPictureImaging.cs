@@ -319,7 +319,7 @@ namespace GdPicture10
         public GdPictureStatus SaveAsTIFF(int imageID, string filePath, TiffCompression compression)
         {
             var s = Img(imageID); if (s == null) return stat;
-            try { TiffWriter.Save(new[] { s.Current }, filePath); s.Compression = compression; return Set(GdPictureStatus.OK); }
+            try { TiffWriter.Save(new[] { s.Current }, filePath, compression); s.Compression = compression; return Set(GdPictureStatus.OK); }
             catch (Exception) { return Set(GdPictureStatus.GenericError); }
         }
 
@@ -403,7 +403,7 @@ namespace GdPicture10
         public GdPictureStatus TiffSaveMultiPageToFile(int multiPageID, string filePath, TiffCompression compression)
         {
             var m = Img(multiPageID); if (m == null) return stat;
-            try { TiffWriter.Save(m.Pages, filePath); m.Compression = compression; return Set(GdPictureStatus.OK); }
+            try { TiffWriter.Save(m.Pages, filePath, compression); m.Compression = compression; return Set(GdPictureStatus.OK); }
             catch (Exception) { return Set(GdPictureStatus.GenericError); }
         }
 
@@ -414,7 +414,7 @@ namespace GdPicture10
             {
                 foreach (var f in files)
                     using (var fs = File.OpenRead(f)) pages.AddRange(ImageStore.Load(fs).Pages);
-                TiffWriter.Save(pages, destFilePath);
+                TiffWriter.Save(pages, destFilePath, compression);
                 return Set(GdPictureStatus.OK);
             }
             catch (FileNotFoundException) { return Set(GdPictureStatus.FileNotFound); }
@@ -424,7 +424,7 @@ namespace GdPicture10
 
         private GdPictureStatus WriteMultiPage(StoredImage m)
         {
-            try { TiffWriter.Save(m.Pages, m.MultiPagePath); return Set(GdPictureStatus.OK); }
+            try { TiffWriter.Save(m.Pages, m.MultiPagePath, m.Compression); return Set(GdPictureStatus.OK); }
             catch (Exception) { return Set(GdPictureStatus.GenericError); }
         }
 

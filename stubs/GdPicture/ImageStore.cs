@@ -107,7 +107,7 @@ namespace GdPicture10
     // bitonal TIFF files, so the stand-in writes them itself.
     internal static class TiffWriter
     {
-        public static void Save(IList<Bitmap> pages, string path)
+        public static void Save(IList<Bitmap> pages, string path, TiffCompression compression = TiffCompression.TiffCompressionNONE)
         {
             using (var fs = new FileStream(ImageStore.LocalPath(path, true), FileMode.Create, FileAccess.Write))
             using (var w = new BinaryWriter(fs))
@@ -117,6 +117,7 @@ namespace GdPicture10
                 foreach (var page in pages)
                 {
                     int bpp; byte[] data = Pixels(page, out bpp);
+                    if (compression == TiffCompression.TiffCompressionLZW) data = Lzw(data);
                     long dataPos = fs.Position; w.Write(data);
                     if ((fs.Position & 1) != 0) w.Write((byte)0);
                     long resPos = fs.Position;
@@ -132,7 +133,7 @@ namespace GdPicture10
                         new uint[] { 256, 4, 1, (uint)page.Width },
                         new uint[] { 257, 4, 1, (uint)page.Height },
                         bpp == 24 ? new uint[] { 258, 3, 3, (uint)bpsPos } : new uint[] { 258, 3, 1, (uint)bpp },
-                        new uint[] { 259, 3, 1, 1 },
+                        new uint[] { 259, 3, 1, compression == TiffCompression.TiffCompressionLZW ? 5u : 1u },
                         new uint[] { 262, 3, 1, bpp == 24 ? 2u : 1u },
                         new uint[] { 273, 4, 1, (uint)dataPos },
                         new uint[] { 277, 3, 1, bpp == 24 ? 3u : 1u },
@@ -151,6 +152,31 @@ namespace GdPicture10
                     nextIfdPtr = fs.Position; w.Write(0u);
                 }
             }
+        }
+
+        // TIFF's LZW (compression 5): codes of 9 to 12 bits, most significant bit first, a clear code at the start and
+        // when the table is full, the end code last.
+        private static byte[] Lzw(byte[] data)
+        {
+            var o = new List<byte>(data.Length / 2 + 16);
+            int acc = 0, nacc = 0, width = 9, next = 258, w = -1;
+            var table = new Dictionary<int, int>();
+            Action<int> put = code => { acc = (acc << width) | code; nacc += width; while (nacc >= 8) { o.Add((byte)(acc >> (nacc - 8))); nacc -= 8; } acc &= (1 << nacc) - 1; };
+            put(256);
+            foreach (byte b in data)
+            {
+                if (w < 0) { w = b; continue; }
+                int code; if (table.TryGetValue((w << 8) | b, out code)) { w = code; continue; }
+                put(w);
+                table[(w << 8) | b] = next++;
+                w = b;
+                if (next == 4094) { put(256); table.Clear(); next = 258; width = 9; }
+                else if (next > (1 << width) - 1) width++;
+            }
+            if (w >= 0) put(w);
+            put(257);
+            if (nacc > 0) o.Add((byte)(acc << (8 - nacc)));
+            return o.ToArray();
         }
 
         private static byte[] Pixels(Bitmap page, out int bpp)

@@ -158,4 +158,39 @@ Public Class ProfileFilingTests
                       End Sub)
         Assert.Contains("Sheet 1", value)
     End Sub
+
+    ' A page turned, the change reset and the page negated: its thumbnail shows the negated upright page, not the
+    ' turned one kept under the same file name.
+    <Fact>
+    Public Sub AnEditAfterResetRedrawsThePagesThumbnail()
+        Dim shown As String = Nothing
+        Run("UR0001", Sub(f)
+                          Dim viewer = C(Of DVImageViewer.DVViewer)(f, "sylaLin")
+                          Dim gallery = C(Of DevExpress.XtraBars.Ribbon.GalleryControl)(viewer, "mainGallery").Gallery
+                          Dim page = CType(gallery.Groups(0).Items(0).Tag, DVImageViewer.DVViewer.PageDetails)
+                          For Each cmd As String In {"tbtnRotateright", "tbtnReset", "tbtnNegate"}
+                              viewer.SetPageFocus(page.DocId, page.PageId)
+                              C(Of DevExpress.XtraBars.BarItem)(f, cmd).PerformClick()
+                          Next
+                          Dim img = CType(gallery.Groups(0).Items(0).Image, Drawing.Bitmap)
+                          shown = If(img.Width < img.Height, "upright ", "turned ") & img.GetPixel(2, 2).Name
+                      End Sub)
+        Assert.Equal("upright ff000000", shown)
+    End Sub
+
+    ' Delete document: the other document keeps the name typed for it, and the page counter counts what is left.
+    <Fact>
+    Public Sub DeletingADocumentKeepsTheOthersNameAndCountsThePagesLeft()
+        Dim shown As String = Nothing
+        Run("UR0001", Sub(f)
+                          Dim viewer = C(Of DVImageViewer.DVViewer)(f, "sylaLin"), master = C(Of DataSet)(f, "dsscan").Tables("MASTER")
+                          viewer.SetDocumentFocus(CInt(master.Rows(1)("DOCID")))
+                          C(Of Control)(f, "mrusim_filename").Text = "KEEP-B"
+                          viewer.SetDocumentFocus(CInt(master.Rows(0)("DOCID")))
+                          C(Of DevExpress.XtraBars.BarItem)(f, "tbtnDeleteDoc").PerformClick()
+                          Dim gallery = C(Of DevExpress.XtraBars.Ribbon.GalleryControl)(viewer, "mainGallery").Gallery
+                          shown = gallery.Groups(0).Caption & ", " & CStr(C(Of DevExpress.XtraBars.BarEditItem)(f, "tbstTotalPages").EditValue)
+                      End Sub)
+        Assert.Equal("KEEP-B, 1 Page", shown)
+    End Sub
 End Class

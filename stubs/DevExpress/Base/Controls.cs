@@ -240,6 +240,7 @@ namespace DevExpress.XtraEditors
                 case ImageLocation.MiddleCenter: ImageAlign = ContentAlignment.MiddleCenter; TextImageRelation = TextImageRelation.Overlay; break;
                 case ImageLocation.TopCenter: ImageAlign = ContentAlignment.TopCenter; TextImageRelation = TextImageRelation.ImageAboveText; break;
                 case ImageLocation.MiddleRight: ImageAlign = ContentAlignment.MiddleRight; TextImageRelation = TextImageRelation.TextBeforeImage; break;
+                case ImageLocation.TopRight: ImageAlign = ContentAlignment.TopRight; TextImageRelation = TextImageRelation.Overlay; break;
                 default: ImageAlign = ContentAlignment.MiddleLeft; TextImageRelation = img != null && Text.Length > 0 ? TextImageRelation.ImageBeforeText : TextImageRelation.Overlay; break;
             }
         }

@@ -462,6 +462,8 @@ namespace DevExpress.XtraEditors
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemLookUpEditBase();
         public new RepositoryItemLookUpEditBase Properties => (RepositoryItemLookUpEditBase)base.Properties;
         protected override Control CreatePopupContent() => null;
+        // a lookup shows the display text of its key, also while it has the focus
+        protected override bool ShowRawWhileFocused => false;
         public object GetSelectedDataRow() => Properties.GetDataSourceRowByKeyValue(EditValue);
         public int ItemIndex { get => Properties.GetIndexByKeyValue(EditValue); set => ChangeEditValue(value < 0 ? null : Properties.GetDataSourceValue(Properties.ValueMember, value), false); }
         public override string Text
