@@ -333,6 +333,8 @@ Partial Public Class frmgdpict_scanner
         If dblBlnkPg <> -1 Then spnBlnkPg.Value = CDec(dblBlnkPg)
         blnsetflnm = False
         setFilename_afterscan(dr, mode)
+        ' a job that files by profile has its profile in the property panel, as the import and Clear all leave it
+        If Not CBool(strfilling_manual) Then PropProfSim.getProfilebased_filling(strfilling_profile, False, "")
     End Sub
 
     ''' <summary>After a rename in the filing tree: the renamed folder's parent (strName) is read again.</summary>
@@ -363,7 +365,10 @@ Partial Public Class frmgdpict_scanner
             sylaLin.DocFieldName = "DOCNAME" : sylaLin.DocOrderFieldName = "ORDERID"
             sylaLin.PageOrderFieldName = "ORDERID" : sylaLin.FileNameFieldName = "FILENAME"
             sylaLin.Databind(dsscan, True)
-            PropProfSim.ObjDB = objdb
+            ' pasted copies of pages are kept in the scan folder, beside the scanned pages
+            sylaLin.ScanDocFolderName = IO.Path.GetDirectoryName(strScanFolderName)
+            ' the signed-in user for the property control's rights checks and dynamic indexes, as 009's import hands it
+            PropProfSim.clear_lkpProfile(DVImport.MainModule.strUserId, JalraVex.mainmodule.ConnectionString)
             PropProfSim.createDSFl_prof()
             If dtADR.Columns.Count = 0 Then createTableADR()
             ' the size of the thumbnails the import stores with each document
@@ -520,17 +525,20 @@ Partial Public Class frmgdpict_scanner
     Private Sub tbtnDelPg_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnDelPg.ItemClick, popbtnDelpage.ItemClick
         sylaLin.DeleteSelectedPages()
         enable_Disable_Import(0)
+        TotalPagecount()
     End Sub
 
     Private Sub tbtnDeleteDoc_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnDeleteDoc.ItemClick, popDocDelete.ItemClick
         sylaLin.DeleteSelectedDocuments()
         enable_Disable_Import(0)
+        TotalPagecount()
     End Sub
 
     ''' <summary>From the focused page to the end of its document.</summary>
     Private Sub tbtnDeletetillend_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnDeletetillend.ItemClick
         sylaLin.DeletePagesTillEnd()
         enable_Disable_Import(0)
+        TotalPagecount()
     End Sub
 
     ''' <summary>The page view's first, previous, next and last page of the document shown, shown as page view shows a page.</summary>
@@ -757,7 +765,12 @@ Partial Public Class frmgdpict_scanner
                 oGdPictureImaging.SetROI(l, t, w, h)
                 ocrtext = oGdPictureImaging.OCRTesseractDoOCR(Main_image_id, If(String.IsNullOrEmpty(ocrLang), "eng", ocrLang), Application.StartupPath & "\OCR", "")
                 oGdPictureImaging.SetROI(0, 0, 0, 0)
-                If TypeOf focusedcontrol Is Control Then CType(focusedcontrol, Control).Text = ocrtext
+                ' in the index grid the text goes into the cell the user is in, as the grid's own paste puts it
+                If focusedcontrol Is PropProfSim Then
+                    PropProfSim_MouseDown(PropProfSim, Nothing)
+                ElseIf TypeOf focusedcontrol Is Control Then
+                    CType(focusedcontrol, Control).Text = ocrtext
+                End If
             ElseIf GdViewer1.MouseMode = GdPicture10.ViewerMouseMode.MouseModeAreaSelection Then
                 blnupdatingTracker = True
                 tbspnLeft.EditValue = l : tbspnTop.EditValue = t : tbspnWidth.EditValue = w : tbspnHeight.EditValue = h
@@ -841,6 +854,7 @@ Partial Public Class frmgdpict_scanner
         Dim ofile As DVImageViewer.DVViewer.DocDetails = CType(docs(0), DVImageViewer.DVViewer.DocDetails)
         Dim name As String = GalbeRio.ModMain.RemoveUnreadablechrs(mrusim_filename.Text.Trim)
         PropProfSim.setFiledetailsprofiledata(ofile.DocId, name, strfolderid, lkpSimSection.EditValue, GalbeRio.ModMain.RemoveUnreadablechrs(txtSimDesc.Text.Trim), "", ProfileProperty.ProfileProperty.OCRProf.FromImport, "", -1, "", getExtension, False, False, True)
+        dsscan.Tables("MASTER").Select("DOCID='" & ofile.DocId & "'")(0)("DOCNAME") = name
         sylaLin.UpdateDocumentName(ofile.DocId, name)
     End Sub
 

@@ -86,6 +86,7 @@ namespace DevExpress.XtraEditors
         protected internal DevExpress.XtraEditors.ViewInfo.BaseEditViewInfo ViewInfo => viewInfo ?? (viewInfo = CreateViewInfo());
         public virtual object EditValue { get => editValue; set => ChangeEditValue(value, false); }
         public bool IsModified { get; set; }
+        public bool DoValidate() { var c = new CancelEventArgs(); OnValidating(c); if (!c.Cancel) OnValidated(EventArgs.Empty); return !c.Cancel; }
         static readonly ErrorProvider errors = new ErrorProvider { BlinkStyle = ErrorBlinkStyle.NeverBlink };
         string errorText = "";
         public string ErrorText { get => errorText; set { errorText = value ?? ""; errors.SetError(this, errorText); } }
@@ -461,6 +462,8 @@ namespace DevExpress.XtraEditors
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemLookUpEditBase();
         public new RepositoryItemLookUpEditBase Properties => (RepositoryItemLookUpEditBase)base.Properties;
         protected override Control CreatePopupContent() => null;
+        // a lookup shows the display text of its key, also while it has the focus
+        protected override bool ShowRawWhileFocused => false;
         public object GetSelectedDataRow() => Properties.GetDataSourceRowByKeyValue(EditValue);
         public int ItemIndex { get => Properties.GetIndexByKeyValue(EditValue); set => ChangeEditValue(value < 0 ? null : Properties.GetDataSourceValue(Properties.ValueMember, value), false); }
         public override string Text
