@@ -59,6 +59,8 @@ key.SetValue("FileStreamExist", "True");
 key.SetValue("LNCULTURE", "en-US");
 // The OCR service on, as setup's installer (014 fmrser) leaves it: Start all starts it then.
 if (key.GetValue("OCRService") == null) key.SetValue("OCRService", "True");
+// The alert service (002) restarts a stuck OCR service when this is set; setup (014 fmrser) writes it "TRUE".
+if (key.GetValue("RestartOCRService") == null) key.SetValue("RestartOCRService", "TRUE");
 // The proxy settings setup leaves empty (no proxy chosen yet: the Proxy tab falls back to its second option).
 foreach (var v in new[] { "PxSetting", "PxIP", "PxPort", "PxUser", "PxPwd" })
     if (key.GetValue(v) == null) key.SetValue(v, "");

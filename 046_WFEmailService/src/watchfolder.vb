@@ -152,17 +152,17 @@ Public Class watchfolder
         Dim folderId As String = Destination(dr, strFile, row, advanced)
         Dim folder As DataTable = Query(objDB, "SELECT SECURITYID, AUDITID FROM FOLDERSTRUCTURE WHERE FOLDERID = @FOLDERID", "FOLDERID", folderId)
         Dim keep As Boolean = CBool(dr("KEEPORIGINALDATE"))
-        Dim names As New ArrayList From {"OPERATION", "FILE_STATUS", "FID", "FNAME", "FSIZE", "UID", "VERNOTE", "PAGECOUNT", "OCRFLAG", "SEID", "ATID",
+        Dim names As New ArrayList From {"OPERATION", "FILE_STATUS", "FID", "FNAME", "FDESC", "FSIZE", "UID", "VERNOTE", "PAGECOUNT", "OCRFLAG", "SEID", "ATID",
             "PROFILEID", "PROPERTYIDS", "PROPERTYVALS", "CREATEDDATE", "MODIFIEDDATE", "ACCESSEDDATE", "DOCUMENT", "FILEID"}
-        Dim values As New ArrayList From {"IMPORT", "NEWFILE", folderId, name, bytes.Length, If(IsDBNull(dr("IMPORTOWNER")), "UR0001", dr("IMPORTOWNER")),
+        Dim values As New ArrayList From {"IMPORT", "NEWFILE", folderId, name, dr("DESCRIPTION"), bytes.Length, If(IsDBNull(dr("IMPORTOWNER")), "UR0001", dr("IMPORTOWNER")),
             "Original File", pageCount, If(Path.GetExtension(name).ToUpper(Cl_En) = ".PDF", 3, 2), folder.Rows(0)("SECURITYID"), folder.Rows(0)("AUDITID"), dr("PROFILEID"),
             If(propertyIds = "", DBNull.Value, CObj(propertyIds)), If(propertyIds = "", DBNull.Value, CObj(propertyValues)),
             If(keep, info.CreationTime, Now), If(keep, info.LastWriteTime, Now), If(keep, info.LastAccessTime, Now), bytes, DBNull.Value}
-        Dim directions As New ArrayList From {1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 3}
-        Dim types As New ArrayList From {SqlDbType.VarChar, SqlDbType.VarChar, SqlDbType.VarChar, SqlDbType.NVarChar, SqlDbType.BigInt, SqlDbType.Char, SqlDbType.NVarChar,
+        Dim directions As New ArrayList From {1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 3}
+        Dim types As New ArrayList From {SqlDbType.VarChar, SqlDbType.VarChar, SqlDbType.VarChar, SqlDbType.NVarChar, SqlDbType.NVarChar, SqlDbType.BigInt, SqlDbType.Char, SqlDbType.NVarChar,
             SqlDbType.Int, SqlDbType.SmallInt, SqlDbType.VarChar, SqlDbType.VarChar, SqlDbType.VarChar, SqlDbType.VarChar, SqlDbType.NVarChar, SqlDbType.DateTime,
             SqlDbType.DateTime, SqlDbType.DateTime, SqlDbType.VarBinary, SqlDbType.Char}
-        Dim sizes As New ArrayList From {20, 20, 10, 255, 8, 6, 100, 4, 2, 10, 10, 6, 1000, 1000, 8, 8, 8, Math.Max(bytes.Length, 1), 10}
+        Dim sizes As New ArrayList From {20, 20, 10, 255, -1, 8, 6, 100, 4, 2, 10, 10, 6, 1000, 1000, 8, 8, 8, Math.Max(bytes.Length, 1), 10}
         Dim output As New ArrayList
         objDB.storeProcedureNonQuery("NEWFILE", names, values, directions, output, types, sizes)
         WriteLogServer("Watch folder " & dr("FOLDERNAME").ToString & ": imported " & strFile & " as " & output(0).ToString)

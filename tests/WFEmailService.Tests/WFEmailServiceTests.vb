@@ -52,8 +52,8 @@ Public Class WFEmailServiceTests
     Private Shared Function AddWatchFolder(ByVal path As String, ByVal filter As Object) As Integer
         Using db As New clsSQLDBOperation(cs)
             db.OpenConnection()
-            db.storeProcedureNonQuery("NEWWATCHFOLDER", New ArrayList From {"FNAME", "FPATH", "LOC_OR_GLOBAL", "CHECKMINUTES", "DELETEFROMSOURCE", "LOCATION", "PROFILEID", "PROPERTYID", "PROPERTYVALUE", "FILTEREXTENSION"},
-                New ArrayList From {"Scans", path, True, 5, True, "FD00000001", "PR0001", "PP0001♠", "ACME♠", filter})
+            db.storeProcedureNonQuery("NEWWATCHFOLDER", New ArrayList From {"FNAME", "FPATH", "LOC_OR_GLOBAL", "CHECKMINUTES", "DELETEFROMSOURCE", "LOCATION", "PROFILEID", "PROPERTYID", "PROPERTYVALUE", "FILTEREXTENSION", "DESC"},
+                New ArrayList From {"Scans", path, True, 5, True, "FD00000001", "PR0001", "PP0001♠", "ACME♠", filter, "Scanned letters"})
         End Using
         Return Count("SELECT MAX(WFID) FROM WATCHFOLDER")
     End Function
@@ -70,6 +70,7 @@ Public Class WFEmailServiceTests
         Dim fileId As String = CStr(SqlServerFixture.Scalar("SELECT FILEID FROM CONTAINER WHERE FILENAME='scan1.txt' AND FOLDERID='FD00000001' AND PROFID='PR0001'"))
         Assert.Equal("first scan", Text.Encoding.UTF8.GetString(CType(SqlServerFixture.Scalar("SELECT DOCUMENT FROM CONTAINER WHERE FILEID=@p0", fileId), Byte())))
         Assert.Equal("ACME", SqlServerFixture.Scalar("SELECT PROPERTYVALUE FROM FILEPROPERTIES WHERE FILEID=@p0 AND PROPERTYID='PP0001'", fileId))
+        Assert.Equal("Scanned letters", SqlServerFixture.Scalar("SELECT FILEDESC FROM CONTAINER WHERE FILEID=@p0", fileId))
         Assert.False(File.Exists(Path.Combine(dir, "scan1.txt")))
     End Sub
 
