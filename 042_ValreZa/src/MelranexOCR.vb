@@ -182,6 +182,8 @@ Protected Overrides Sub OnStart(ByVal args() As String)
             ' The PDF-XChange COM objects are created on this thread by InitPDFControl, so it runs
             ' as a single-threaded apartment.
             iniThread.SetApartmentState(ApartmentState.STA)
+            ' The worker loops for good: it ends with the service's program once the service has stopped.
+            iniThread.IsBackground = True
             iniThread.Start()
         Catch ex As Exception
             WriteLogOCR(ex.ToString())

@@ -117,6 +117,54 @@ Public Class EditorsLeftoversTests
         f.Dispose()
     End Sub
 
+    ' A rule's attachment folder picked with the box's "..." (the repository picker) is checked when the focus leaves the
+    ' box, as the user goes on to Next, and stored as the folder's id.
+    <Fact>
+    Public Sub AnAttachmentFolderPickedWithTheEllipsisIsStored()
+        Dim name As String = "e" & Guid.NewGuid.ToString("N").Substring(0, 8), folderId As String = "FA" & name.Substring(1, 8)
+        SqlServerFixture.Scalar("INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME) VALUES (@p0,@p1)", folderId, "Att" & name)
+        Dim f As frmServer = Open("frmServer_trvLeft_Node35")
+        Using b As New Boxes(DialogResult.Yes)
+            b.On(Of OpenVault.frmOpenvault)(Sub(v)
+                                                v.arrIDPath.Add(folderId)
+                                                v.arrNamePath.Add("DV\Att" & name)
+                                                v.DialogResult = DialogResult.OK
+                                            End Sub)
+            b.On(Of frmEmailCaptureRules)(Sub(d)
+                                              Boxes.Find(Of TextEdit)(d, "txtRuleName").Text = "attachments"
+                                              Boxes.Find(Of CheckEdit)(d, "ckbCaptureAll").Checked = True
+                                              Click(d, "btnNext2")
+                                              Click(d, "btnNext3")
+                                              Boxes.Find(Of CheckEdit)(d, "ckbAttachment").Checked = True
+                                              Boxes.Find(Of TextEdit)(d, "txtAttachmentName").Text = "scan"
+                                              Dim be = Boxes.Find(Of ButtonEdit)(d, "btnAttachmentBrowse")
+                                              be.Controls.OfType(Of Button).First.PerformClick()
+                                              Boxes.Find(Of SimpleButton)(d, "btnClose").Focus()
+                                              Click(d, "btnClose")
+                                              If d.Visible Then d.Close()
+                                          End Sub)
+            b.On(Of frmEmailCapture)(Sub(d)
+                                         Boxes.Find(Of TextEdit)(d, "txtEmailName").Text = name
+                                         Boxes.Find(Of TextEdit)(d, "txtServer").Text = "127.0.0.1"
+                                         Boxes.Find(Of TextEdit)(d, "txtUserName").Text = "capture@example.org"
+                                         Boxes.Find(Of LookUpEdit)(d, "lkpMailServer").EditValue = 1
+                                         Dim folders As ComboBoxEdit = Boxes.Find(Of ComboBoxEdit)(d, "cmbFolder")
+                                         folders.Properties.Items.Add("INBOX")
+                                         folders.SelectedIndex = 0
+                                         Boxes.Find(Of SpinEdit)(d, "btnInterval").EditValue = 5
+                                         Boxes.Find(Of SimpleButton)(d, "btnNext1").Enabled = True
+                                         Click(d, "btnNext1")
+                                         Click(d, "btnAddNewRule")
+                                         Click(d, "btnFinalSave")
+                                         If d.Visible Then d.Close()
+                                     End Sub)
+            Click(f, "btnEmailSave")
+        End Using
+        Assert.StartsWith(folderId, SqlServerFixture.Scalar("SELECT ATTACHMENTSAVELOCATION FROM EMAILCAPTUREFILLING WHERE RULEFILLINGID IN (SELECT RULEFILLINGID FROM EMAILCAPTURERULEFILLING " &
+            "WHERE EMAILCAPTUREID IN (SELECT EMAILCAPTUREID FROM EMAILCAPTURE WHERE CAPTURENAME=@p0))", name).ToString)
+        f.Dispose()
+    End Sub
+
     ' Copy opens the focused capture job with its values and rules; saved under a new name it is a second job, the
     ' first one unchanged.
     <Fact>

@@ -266,7 +266,9 @@ namespace DevExpress.XtraEditors
                 b.FlatAppearance.BorderSize = 1;
                 if (!string.IsNullOrEmpty(eb.ToolTip)) Look.Tip(b, eb.ToolTip);
                 b.Spin = this is BaseSpinEdit;
-                b.Click += (s, e) => { upperHalf = b.UpperHalf; PerformClick(eb); };
+                // As in the real editor, a press on its button puts the focus into the editor, and it is back there when a
+                // dialog the press opened has closed (its LostFocus comes when the user moves on).
+                b.Click += (s, e) => { upperHalf = b.UpperHalf; if (box.CanFocus) box.Focus(); PerformClick(eb); if (box.CanFocus && !box.Focused) box.Focus(); };
                 buttons.Add(b); map[eb] = b; Controls.Add(b);
             }
             if (box.Visible) box.BringToFront();
