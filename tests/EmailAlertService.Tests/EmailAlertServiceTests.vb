@@ -92,6 +92,22 @@ Public Class EmailAlertServiceTests
         Assert.Equal("DONE", SqlServerFixture.Scalar("SELECT SENDSTATUS FROM EMAILALERTQUEUE WHERE EMAILSUBJECT='Nightly backup'"))
     End Sub
 
+    ' A document's E-mail from the web client's row menu, as its page queues it (ADDEMAILALERTQUEUE with the file's id):
+    ' the mail goes out with the document attached.
+    <Fact>
+    Public Sub QueuedMailCarriesTheDocumentItNames()
+        SqlServerFixture.Scalar("INSERT INTO CONTAINER (FILEID,FILENAME,FOLDERID,FILEDELETEFLAG,FILESIZE,DOCUMENT) VALUES ('FL00000081','offer.txt','FD00000001','N',13,@p0)", Text.Encoding.ASCII.GetBytes("the offer 123"))
+        SqlServerFixture.Scalar("EXEC ADDEMAILALERTQUEUE @EMAILALERTID=@p0, @EMAILFROM='jane@corp.example', @EMAILTO='boss@corp.test', @EMAILCC=NULL, @EMAILBCC=NULL, " &
+            "@EMAILSUBJECT='The offer', @EMAILBODY='see attached', @ATTACHFILEID='FL00000081'", Guid.NewGuid.ToString.Substring(0, 20))
+        Using alert As New EmailAlert
+            alert.tmrEmail_TimerCallBack()
+        End Using
+        Assert.True(ArrivedWith("Subject: The offer"))
+        Dim mail As String = SqlServerFixture.Mail.Received().First(Function(m) m.Contains("Subject: The offer"))
+        Assert.Contains("Content-Disposition: attachment; filename=offer", mail)
+        Assert.Contains("the offer 123", mail)
+    End Sub
+
     <Fact>
     Public Sub DueAlertDigestListsItsEventsOnce()
         SqlServerFixture.Scalar("INSERT INTO EMAILALERTFREQUENCY (EMAILALERTID,EMAILALERTNAME,USERID,FREQUENCYTYPE,FREQUENCYDAY,DUEDATE,SENDSTATUS) VALUES ('EA00000001','Contracts','UR0101','DayInterval',1,@p0,'PENDING')", Now.AddMinutes(-1))
