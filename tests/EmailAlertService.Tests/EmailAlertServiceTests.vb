@@ -143,6 +143,31 @@ Public Class EmailAlertServiceTests
         End Try
     End Sub
 
+    ' A cabinet made in the web client by a user without an address of his own, its alert saved with "All" ticked to the
+    ' address typed on the Alerts tab (NEWFOLDER as NewCabinet passes it): an upload and a delete in it reach that address.
+    <Fact>
+    Public Sub ACabinetAlertOnAllEventsMailsItsUploadAndDeleteToTheAlertsAddress()
+        Dim folder As String = CStr(SqlServerFixture.Scalar("DECLARE @F CHAR(10) EXEC NEWFOLDER @UID='UR0102', @FNAME=N'Leases', @FOLDERID=@F OUTPUT, @ALERTFLAG=1, " &
+            "@ALERTNAME=N'Leases watch', @USEREMAIL=N'owner@corp.test', @ALERTVALUE='01111111111111111111111111111', @FREQTYPE='Daily', @FREQDAY='', @FREQTIME='' SELECT @F"))
+        Dim alertId As String = CStr(SqlServerFixture.Scalar("SELECT EMAILALERTID FROM EMAILALERTSETTINGS WHERE FILEFOLDERID=@p0", folder))
+        SqlServerFixture.Scalar("UPDATE USERMASTER SET EMAIL=NULL WHERE USERID='UR0102'")
+        Try
+            SqlServerFixture.Scalar("INSERT INTO CONTAINER (FILEID,FILENAME,FOLDERID,FILEDELETEFLAG) VALUES ('FL00000092','lease-7.pdf',@p0,'N')", folder)
+            SqlServerFixture.Scalar("EXEC ADDAUDITEVENT 'FL00000092','UR0102',3,2,NULL,0 EXEC ADDAUDITEVENT 'FL00000092','UR0102',15,2,NULL,0")
+            Using alert As New EmailAlert
+                alert.tmrEmail_TimerCallBack()
+            End Using
+            Assert.True(ArrivedWith("lease-7.pdf"))
+            Dim mail As String = SqlServerFixture.Mail.Received().First(Function(m) m.Contains("lease-7.pdf"))
+            Assert.Contains("To: owner@corp.test", mail)
+            Assert.Contains("Imported", mail)
+            Assert.Contains("Deleted", mail)
+        Finally
+            SqlServerFixture.Scalar("UPDATE USERMASTER SET EMAIL='bob@corp.example' WHERE USERID='UR0102'")
+            SqlServerFixture.Scalar("EXEC UPDATE_FOLDER_FILE_DRAWER @FFCOLLECTION=@p0, @EMAILALERTID=@p1, @ALERTVALUE=''", folder & ",", alertId)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ImmediateQueueSendsUnderTheSendersName()
         SqlServerFixture.Scalar("INSERT INTO EMAILQUEUEIMMEDIATE (EMAILFROM,EMAILTO,EMAILSUBJECT,EMAILBODY) VALUES ('Jane Doe' + NCHAR(9824) + 'jane@corp.example','bob@corp.example','Please sign','now')")
