@@ -46,6 +46,9 @@ namespace System.Management
                 case "win32_networkadapterconfiguration": return Adapters();
                 case "win32_operatingsystem": var os = OsName(); return new List<Dictionary<string, object>> { Row("Name", os, "Caption", os) };
                 case "win32_computersystem": return new List<Dictionary<string, object>> { Row("Name", Environment.MachineName, "DomainRole", (ushort)0) };
+                // The suite's services as the service-controller stand-in runs them: under mono-service as this machine's user.
+                case "win32_service": return new[] { "MelranexFileServer", "MelranexOCRSB", "MelranexJobs", "MelranexAlerts", "MelranexEmailCapture", "MSSQL$MELRANEX" }
+                    .Select(n => Row("Name", n, "StartName", ".\\" + Environment.UserName)).ToList();
                 default: return new List<Dictionary<string, object>>();
             }
         }

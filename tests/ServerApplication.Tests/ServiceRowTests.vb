@@ -45,4 +45,27 @@ Public Class ServiceRowTests
             f.Dispose()
         End Try
     End Sub
+
+    ' The alert service started from outside the window (as the README starts it) while another tab is open: opening the
+    ' Services tab shows it running, and each row the account its service runs under.
+    <Fact>
+    Public Sub OpeningTheServicesTabShowsTheStatesAndAccounts()
+        Dim f As New frmServer
+        f.Show()
+        Dim tc As DevExpress.XtraTab.XtraTabControl = Boxes.Find(Of DevExpress.XtraTab.XtraTabControl)(f, "tcServer")
+        Dim gv As GridView = CType(Boxes.Find(Of GridControl)(f, "gcServices").MainView, GridView)
+        Dim row As Integer = Rows(gv, "Tag").IndexOf("ALERT")
+        Try
+            tc.SelectedTabPageIndex = 1
+            Using sc As New ServiceProcess.ServiceController("MelranexAlerts")
+                sc.Start()
+            End Using
+            tc.SelectedTabPageIndex = 0
+            Assert.Equal(Status("ServiceStatus_Running"), CStr(gv.GetRowCellValue(row, "Status")))
+            Assert.Equal(".\" & Environment.UserName, CStr(gv.GetRowCellValue(row, "Logon As*")))
+        Finally
+            If Runs() Then Process.Start("kill", File.ReadAllText(LockFile).Trim).WaitForExit()
+            f.Dispose()
+        End Try
+    End Sub
 End Class
