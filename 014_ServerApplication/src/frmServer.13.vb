@@ -606,7 +606,8 @@ Partial Public Class frmServer
 #Region "Others, full-text search, help and proxy"
     ''' <summary>
     ''' A tab's settings as it is opened: the Proxy Setting tab hosts ucProxySettings (built once),
-    ''' the Others tab shows the stored options, User Connections the users logged in, Services the services' states.
+    ''' the Others tab shows the stored options, User Connections the users logged in, Services (once its grid is filled) the
+    ''' services' states.
     ''' </summary>
     Private Sub tcServer_SelectedPageChanged(sender As Object, e As DevExpress.XtraTab.TabPageChangedEventArgs) Handles tcServer.SelectedPageChanged
         Try
@@ -616,7 +617,7 @@ Partial Public Class frmServer
                 LoadOtherSettings()
             ElseIf e.Page Is tpClient Then
                 FillConnectedClients()
-            ElseIf e.Page Is tpService Then
+            ElseIf e.Page Is tpService AndAlso gcServices.DataSource IsNot Nothing Then
                 service_status()
             End If
         Catch ex As Exception
