@@ -606,7 +606,8 @@ Partial Public Class frmServer
 #Region "Others, full-text search, help and proxy"
     ''' <summary>
     ''' A tab's settings as it is opened: the Proxy Setting tab hosts ucProxySettings (built once),
-    ''' the Others tab shows the stored options, User Connections the users logged in, Users the users.
+    ''' the Others tab shows the stored options, User Connections the users logged in, Users the users, Services (once its
+    ''' grid is filled) the services' states.
     ''' </summary>
     Private Sub tcServer_SelectedPageChanged(sender As Object, e As DevExpress.XtraTab.TabPageChangedEventArgs) Handles tcServer.SelectedPageChanged
         Try
@@ -618,6 +619,8 @@ Partial Public Class frmServer
                 FillConnectedClients()
             ElseIf e.Page Is tpUsers Then
                 FillUsers()
+            ElseIf e.Page Is tpService AndAlso gcServices.DataSource IsNot Nothing Then
+                service_status()
             End If
         Catch ex As Exception
             WriteLogServer(ex.ToString)

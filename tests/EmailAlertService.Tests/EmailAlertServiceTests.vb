@@ -92,6 +92,22 @@ Public Class EmailAlertServiceTests
         Assert.Equal("DONE", SqlServerFixture.Scalar("SELECT SENDSTATUS FROM EMAILALERTQUEUE WHERE EMAILSUBJECT='Nightly backup'"))
     End Sub
 
+    ' A document's E-mail from the web client's row menu, as its page queues it (ADDEMAILALERTQUEUE with the file's id):
+    ' the mail goes out with the document attached.
+    <Fact>
+    Public Sub QueuedMailCarriesTheDocumentItNames()
+        SqlServerFixture.Scalar("INSERT INTO CONTAINER (FILEID,FILENAME,FOLDERID,FILEDELETEFLAG,FILESIZE,DOCUMENT) VALUES ('FL00000081','offer.txt','FD00000001','N',13,@p0)", Text.Encoding.ASCII.GetBytes("the offer 123"))
+        SqlServerFixture.Scalar("EXEC ADDEMAILALERTQUEUE @EMAILALERTID=@p0, @EMAILFROM='jane@corp.example', @EMAILTO='boss@corp.test', @EMAILCC=NULL, @EMAILBCC=NULL, " &
+            "@EMAILSUBJECT='The offer', @EMAILBODY='see attached', @ATTACHFILEID='FL00000081'", Guid.NewGuid.ToString.Substring(0, 20))
+        Using alert As New EmailAlert
+            alert.tmrEmail_TimerCallBack()
+        End Using
+        Assert.True(ArrivedWith("Subject: The offer"))
+        Dim mail As String = SqlServerFixture.Mail.Received().First(Function(m) m.Contains("Subject: The offer"))
+        Assert.Contains("Content-Disposition: attachment; filename=offer", mail)
+        Assert.Contains("the offer 123", mail)
+    End Sub
+
     <Fact>
     Public Sub DueAlertDigestListsItsEventsOnce()
         SqlServerFixture.Scalar("INSERT INTO EMAILALERTFREQUENCY (EMAILALERTID,EMAILALERTNAME,USERID,FREQUENCYTYPE,FREQUENCYDAY,DUEDATE,SENDSTATUS) VALUES ('EA00000001','Contracts','UR0101','DayInterval',1,@p0,'PENDING')", Now.AddMinutes(-1))
@@ -123,6 +139,31 @@ Public Class EmailAlertServiceTests
             Assert.Contains("Checked in", mail)
             Assert.DoesNotContain("Checked out", mail)
         Finally
+            SqlServerFixture.Scalar("EXEC UPDATE_FOLDER_FILE_DRAWER @FFCOLLECTION=@p0, @EMAILALERTID=@p1, @ALERTVALUE=''", folder & ",", alertId)
+        End Try
+    End Sub
+
+    ' A cabinet made in the web client by a user without an address of his own, its alert saved with "All" ticked to the
+    ' address typed on the Alerts tab (NEWFOLDER as NewCabinet passes it): an upload and a delete in it reach that address.
+    <Fact>
+    Public Sub ACabinetAlertOnAllEventsMailsItsUploadAndDeleteToTheAlertsAddress()
+        Dim folder As String = CStr(SqlServerFixture.Scalar("DECLARE @F CHAR(10) EXEC NEWFOLDER @UID='UR0102', @FNAME=N'Leases', @FOLDERID=@F OUTPUT, @ALERTFLAG=1, " &
+            "@ALERTNAME=N'Leases watch', @USEREMAIL=N'owner@corp.test', @ALERTVALUE='01111111111111111111111111111', @FREQTYPE='Daily', @FREQDAY='', @FREQTIME='' SELECT @F"))
+        Dim alertId As String = CStr(SqlServerFixture.Scalar("SELECT EMAILALERTID FROM EMAILALERTSETTINGS WHERE FILEFOLDERID=@p0", folder))
+        SqlServerFixture.Scalar("UPDATE USERMASTER SET EMAIL=NULL WHERE USERID='UR0102'")
+        Try
+            SqlServerFixture.Scalar("INSERT INTO CONTAINER (FILEID,FILENAME,FOLDERID,FILEDELETEFLAG) VALUES ('FL00000092','lease-7.pdf',@p0,'N')", folder)
+            SqlServerFixture.Scalar("EXEC ADDAUDITEVENT 'FL00000092','UR0102',3,2,NULL,0 EXEC ADDAUDITEVENT 'FL00000092','UR0102',15,2,NULL,0")
+            Using alert As New EmailAlert
+                alert.tmrEmail_TimerCallBack()
+            End Using
+            Assert.True(ArrivedWith("lease-7.pdf"))
+            Dim mail As String = SqlServerFixture.Mail.Received().First(Function(m) m.Contains("lease-7.pdf"))
+            Assert.Contains("To: owner@corp.test", mail)
+            Assert.Contains("Imported", mail)
+            Assert.Contains("Deleted", mail)
+        Finally
+            SqlServerFixture.Scalar("UPDATE USERMASTER SET EMAIL='bob@corp.example' WHERE USERID='UR0102'")
             SqlServerFixture.Scalar("EXEC UPDATE_FOLDER_FILE_DRAWER @FFCOLLECTION=@p0, @EMAILALERTID=@p1, @ALERTVALUE=''", folder & ",", alertId)
         End Try
     End Sub
