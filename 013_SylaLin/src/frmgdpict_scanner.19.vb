@@ -1104,13 +1104,14 @@ Partial Public Class frmgdpict_scanner
                                 End If
 
                             Else
-                                ' No separator-field barcode was captured on this page. If setting
-                                ' rows exist, properties that are not pass-on are blanked and
-                                ' pass-on ones keep their last value. If there are no setting
-                                ' rows, every property returns to its value in dtdefaultprop.
+                                ' No separator-field barcode was captured on this page. On a page
+                                ' that starts a document, if setting rows exist, properties that
+                                ' are not pass-on are blanked and pass-on ones keep their last
+                                ' value; if there are none, every property returns to its value in
+                                ' dtdefaultprop. Later pages keep the document's values shown.
                                 ' blnpassfields records that dtProp was changed.
                                 Dim blnpassfields As Boolean = False
-                                If blnPtchcd = True Then
+                                If blnPtchcd = True And ipagecount = 0 Then
                                     Dim drrows As DataRow() = dsScan_Setting.Tables(2).Select("SCANSETTINGID='" & scansettingid & "'")
 
                                     If drrows.Count > 0 Then

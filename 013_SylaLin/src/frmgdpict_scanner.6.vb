@@ -1017,8 +1017,8 @@ Partial Public Class frmgdpict_scanner
                     ' to its dtdefaultprop value.
                     Dim blnupdprop As Boolean = False
 
-                    '' Clear Values Applied to Profile on Default Value Chnage
-                    If blnNone = True Then
+                    '' Clear Values Applied to Profile on Default Value Chnage (at a document's first page)
+                    If blnNone = True And ipgs_in_file = 0 Then
                         Dim arr = dsScan_Setting.Tables(2).Select("SCANSETTINGID='" & scansettingid & "'")
                         If (arr.Count > 0) Then
                             For j As Integer = 0 To arr.Count - 1

@@ -1045,11 +1045,12 @@ Partial Public Class frmgdpict_scanner
                                 End If
                             End If
                         Else
-                            ' No property barcode was found on this page. Properties not marked
-                            ' PASSON are cleared. With no setting rows at all, every property gets
-                            ' its default.
+                            ' No property barcode was found on this page. On a page that starts a
+                            ' document, properties not marked PASSON are cleared; with no setting
+                            ' rows at all, every property gets its default. Later pages keep the
+                            ' document's values shown.
                             Dim blnnomatchbcode As Boolean = False
-                            If blnbarcode Then
+                            If blnbarcode And iCount = 0 Then
                                 Dim drsetting() As DataRow = dsScan_Setting.Tables(2).Select("SCANSETTINGID='" & scansettingid & "'")
                                 If drsetting.Count > 0 Then
                                     For iproperty = 0 To drsetting.Count - 1

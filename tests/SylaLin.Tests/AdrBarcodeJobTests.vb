@@ -142,7 +142,7 @@ Public Class AdrBarcodeJobTests
 
     ' A job filed by the profile PF0001 reads Code 39 barcodes and maps the first one to the index Customer; after
     ' the window is started again the dialog shows the mapping, and a scanned barcode's value is the document's
-    ' Customer.
+    ' Customer, shown in the index panel after the scan of its two pages and kept when the file name is typed.
     <Fact>
     Public Sub AnAdvancedBarcodeMappingIsKeptAndFillsTheIndex()
         Dim dir As String = Folder("ACME-42", "letter")
@@ -173,7 +173,8 @@ Public Class AdrBarcodeJobTests
                 End Sub,
                 Sub(f)
                     Dim prof = C(Of ProfileProperty.ProfileProperty)(f, "PropProfSim")
-                    value = String.Join(",", prof.dsFl_Prof.Tables("PROPERTIES").Rows.Cast(Of DataRow).Select(Function(r) r("DOCID") & ":" & r("PROPERTYID") & "=" & r("PROPERTYVALUE")))
+                    C(Of Control)(f, "mrusim_filename").Text = "ORDER-1"
+                    value = prof.gvProfile.GetRowCellValue(0, "PROPERTYVALUE") & "|" & String.Join(",", prof.dsFl_Prof.Tables("PROPERTIES").Rows.Cast(Of DataRow).Select(Function(r) r("DOCID") & ":" & r("PROPERTYID") & "=" & r("PROPERTYVALUE")))
                 End Sub)
         Finally
             Using cn As New Data.SqlClient.SqlConnection(SqlServerFixture.ConnectionString)
@@ -185,6 +186,6 @@ Public Class AdrBarcodeJobTests
         End Try
         Assert.Equal("PF0001|PR0001|Barcode1|False", stored)
         Assert.Equal("Customer=Barcode1", shown)
-        Assert.Equal("1:PR0001=ACME-42", value)
+        Assert.Equal("ACME-42|1:PR0001=ACME-42", value)
     End Sub
 End Class
