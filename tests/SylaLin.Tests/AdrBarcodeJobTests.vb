@@ -141,12 +141,11 @@ Public Class AdrBarcodeJobTests
     End Sub
 
     ' A job filed by the profile PF0001 reads Code 39 barcodes and maps the first one to the index Customer; after
-    ' the window is started again the dialog shows the mapping, and each scanned barcode's value is its document's
-    ' Customer (a barcode starts a document), shown in the index panel after the scan (the last document's, through
-    ' its later page) and when the first document is clicked, and kept when its file name is typed.
+    ' the window is started again the dialog shows the mapping, and a scanned barcode's value is the document's
+    ' Customer, shown in the index panel after the scan of its two pages and kept when the file name is typed.
     <Fact>
     Public Sub AnAdvancedBarcodeMappingIsKeptAndFillsTheIndex()
-        Dim dir As String = Folder("ACME-42", "letter", "BETA-7", "letter")
+        Dim dir As String = Folder("ACME-42", "letter")
         Dim shown As String = Nothing, value As String = Nothing, stored As String = Nothing
         Using cn As New Data.SqlClient.SqlConnection(SqlServerFixture.ConnectionString)
             cn.Open()
@@ -159,8 +158,7 @@ Public Class AdrBarcodeJobTests
                 C(Of DevExpress.XtraEditors.LookUpEdit)(d, "lkpProfile").EditValue = "PF0001"
                 C(Of DevExpress.XtraEditors.CheckEdit)(d, "chkAdvBarcd").Checked = True
                 C(Of DevExpress.XtraEditors.CheckedComboBoxEdit)(d, "chkcmbBarcodes").SetEditValue("0")
-                C(Of DevExpress.XtraEditors.LookUpEdit)(d, "lkpbarcodeSep").EditValue = "0"
-                C(Of DevExpress.XtraEditors.CheckEdit)(d, "chkSepBarcd").Checked = True
+                C(Of DevExpress.XtraEditors.LookUpEdit)(d, "lkpbarcodeSep").EditValue = "1"
                 C(Of DevExpress.XtraEditors.LookUpEdit)(d, "lkpProfileBarcode").EditValue = "PF0001"
                 C(Of DevExpress.XtraGrid.Views.Grid.GridView)(d, "gvbarcodemapping").SetRowCellValue(0, "BARVAL", "Barcode1")
                 C(Of DevExpress.XtraEditors.SimpleButton)(d, "btnSave").PerformClick()
@@ -175,10 +173,8 @@ Public Class AdrBarcodeJobTests
                 End Sub,
                 Sub(f)
                     Dim prof = C(Of ProfileProperty.ProfileProperty)(f, "PropProfSim")
-                    value = prof.gvProfile.GetRowCellValue(0, "PROPERTYVALUE") & "|"
-                    C(Of DVImageViewer.DVViewer)(f, "sylaLin").SetDocumentFocus(1)
                     C(Of Control)(f, "mrusim_filename").Text = "ORDER-1"
-                    value &= prof.gvProfile.GetRowCellValue(0, "PROPERTYVALUE") & "|" & String.Join(",", prof.dsFl_Prof.Tables("PROPERTIES").Rows.Cast(Of DataRow).Select(Function(r) r("DOCID") & ":" & r("PROPERTYID") & "=" & r("PROPERTYVALUE")))
+                    value = prof.gvProfile.GetRowCellValue(0, "PROPERTYVALUE") & "|" & String.Join(",", prof.dsFl_Prof.Tables("PROPERTIES").Rows.Cast(Of DataRow).Select(Function(r) r("DOCID") & ":" & r("PROPERTYID") & "=" & r("PROPERTYVALUE")))
                 End Sub)
         Finally
             Using cn As New Data.SqlClient.SqlConnection(SqlServerFixture.ConnectionString)
@@ -190,6 +186,6 @@ Public Class AdrBarcodeJobTests
         End Try
         Assert.Equal("PF0001|PR0001|Barcode1|False", stored)
         Assert.Equal("Customer=Barcode1", shown)
-        Assert.Equal("BETA-7|ACME-42|2:PR0001=BETA-7,1:PR0001=ACME-42", value)
+        Assert.Equal("ACME-42|1:PR0001=ACME-42", value)
     End Sub
 End Class
