@@ -858,11 +858,6 @@ Partial Public Class frmgdpict_scanner
         sylaLin.UpdateDocumentName(ofile.DocId, name)
     End Sub
 
-    ''' <summary>The index panel shows the values of the document given the focus (as the scan or the user left them).</summary>
-    Private Sub sylaLin_DocumentFocusChanged(ByVal prevdoc As DVImageViewer.DVViewer.DocDetails, ByVal curdoc As DVImageViewer.DVViewer.DocDetails) Handles sylaLin.DocumentFocusChanged
-        If curdoc IsNot Nothing Then PropProfSim.getFileDetailsprofiledata(curdoc.DocId)
-    End Sub
-
     Private Sub txtSimDesc_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles txtSimDesc.GotFocus
         If blnZoneOCR Then focusedcontrol = sender
     End Sub
