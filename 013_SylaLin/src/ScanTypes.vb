@@ -399,6 +399,10 @@ Partial Public Class frmgdpict_scanner
             enable_Disable_Import(0)
             ' the window opens on the thumbnails, with the thumbnails' command groups
             tbtnThumbnail.Checked = True
+            ' and in the job's filing view, as after the scan-job dialog (a profile job hides the folder tree)
+            If dsScan_Setting.Tables(0).Rows.Count > 0 AndAlso Not blnApndFlg Then
+                If CBool(strfilling_manual) Then tbtnregularfilling_ItemClick(tbtnregularfilling, Nothing) Else tbtnProfilebasedfiling_ItemClick(tbtnProfilebasedfiling, Nothing)
+            End If
         Catch ex As Exception
             GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
         End Try
