@@ -851,13 +851,21 @@ Partial Public Class frmgdpict_scanner
     End Sub
 
     ' ---- the filing panel ----
-    ''' <summary>The name typed is the selected document's file name (as the description and section are taken).</summary>
+    ''' <summary>
+    ''' The name typed is the selected document's file name: its details keep their index values (a document with no
+    ''' details yet takes them as the description and section are taken).
+    ''' </summary>
     Private Sub mrusim_filename_EditValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles mrusim_filename.EditValueChanged
         Dim docs As ArrayList = sylaLin.GetSelectedDocInfo()
         If docs Is Nothing OrElse docs.Count = 0 OrElse mrusim_filename.Text.Trim = "" Then Exit Sub
         Dim ofile As DVImageViewer.DVViewer.DocDetails = CType(docs(0), DVImageViewer.DVViewer.DocDetails)
         Dim name As String = GalbeRio.ModMain.RemoveUnreadablechrs(mrusim_filename.Text.Trim)
-        PropProfSim.setFiledetailsprofiledata(ofile.DocId, name, strfolderid, lkpSimSection.EditValue, GalbeRio.ModMain.RemoveUnreadablechrs(txtSimDesc.Text.Trim), "", ProfileProperty.ProfileProperty.OCRProf.FromImport, "", -1, "", getExtension, False, False, True)
+        Dim details() As DataRow = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & ofile.DocId & "'")
+        If details.Length > 0 Then
+            details(0)("NAME") = name
+        Else
+            PropProfSim.setFiledetailsprofiledata(ofile.DocId, name, strfolderid, lkpSimSection.EditValue, GalbeRio.ModMain.RemoveUnreadablechrs(txtSimDesc.Text.Trim), "", ProfileProperty.ProfileProperty.OCRProf.FromImport, "", -1, "", getExtension, False, False, True)
+        End If
         dsscan.Tables("MASTER").Select("DOCID='" & ofile.DocId & "'")(0)("DOCNAME") = name
         sylaLin.UpdateDocumentName(ofile.DocId, name)
     End Sub
