@@ -125,13 +125,16 @@ Partial Public Class frmScanJobs
         If strADRIDSelection <> "" Then strADRIDSelection = strADRIDSelection.Split("<"c)(0) & "<" & SpnADR.EditValue.ToString
     End Sub
 
-    ''' <summary>Makes a new ADR template (frmNewADR), then lists the templates again.</summary>
+    ''' <summary>Makes a new ADR template (frmNewADR), then lists the templates again with the picked ones ticked.</summary>
     Private Sub HlinkAdd_Click(sender As Object, e As EventArgs) Handles HlinkAdd.Click
         Try
             objfrmNewADR = New frmNewADR
             If objfrmNewADR.ShowDialog(Me) = DialogResult.OK Then
+                gvadr.CloseEditor()
+                Dim picked As String = String.Join(",", dtADR.Select("ADRBLN=True").Select(Function(r) r("ADRID").ToString))
                 dtADR.Rows.Clear()
                 filltableadr_withThumbnail()
+                setdtadr(picked)
             End If
         Catch ex As Exception
             WriteLogError(LogLocation.Client, ex)
