@@ -7,8 +7,11 @@ Imports JalraVex
 ''' reads, and the few values that are the station's own.
 ''' </summary>
 Partial Public Module MainModule
-    ''' <summary>Separator of the fields of a barcode rule (SCAN_BARCODE.RULE).</summary>
-    Public strseparator_2 As String = GalbeRio.ModMain.strProfile_Sep
+    ''' <summary>
+    ''' Separator of the fields of a barcode rule (SCAN_BARCODE.RULE): not strProfile_Sep, which joins the job's rules
+    ''' when it is saved.
+    ''' </summary>
+    Public strseparator_2 As String = GalbeRio.ModMain.strEmailRule_Sep
     Public dsSecurityRight As DataSet
     ''' <summary>The client's name for the scanning station's messages.</summary>
     Public Const MELRANEX_IDENTITY_SB As String = "MELRANEX_IDENTITY_SMB_V5.7"

@@ -183,7 +183,9 @@ Partial Public Class frmScanJobs
 
     ''' <summary>
     ''' One value rule per barcode to read (dtscan_barcode: name, data type, rule), as the save joins them; a barcode
-    ''' with a rule keeps it.
+    ''' with a rule keeps it. The rules are shown one row a barcode: its separator (the Space or New line word, or a
+    ''' text) and its number of parts; OK stores each as the scan reads a rule (parts, strseparator_2, separator) and
+    ''' the barcode value list then offers the parts.
     ''' </summary>
     Private Sub btnSetupValBrkr_Click(sender As Object, e As EventArgs) Handles btnSetupValBrkr.Click
         Try
@@ -197,6 +199,33 @@ Partial Public Class frmScanJobs
                 End If
             Next
             dtscan_barcode.AcceptChanges()
+            Dim rows() As DataRow = dtscan_barcode.Select("SCAN_SETTING_ID='" & sid.Replace("'", "''") & "'")
+            Dim rules As New DataTable
+            rules.Columns.Add("Barcode") : rules.Columns.Add("Separator") : rules.Columns.Add("Parts", GetType(Integer))
+            For Each r As DataRow In rows
+                Dim f() As String = CStr(r("RULE") & "").Split(CChar(strseparator_2))
+                rules.Rows.Add(r("BARCODENAME"), If(f.Length > 1, f(1), ""), CInt(Val(f(0))))
+            Next
+            Using dlg As New XtraForm With {.Text = "Value rules", .ClientSize = New Size(420, 200), .StartPosition = FormStartPosition.CenterParent, .MinimizeBox = False, .MaximizeBox = False}
+                Dim gd As New DevExpress.XtraGrid.GridControl With {.Dock = DockStyle.Fill}
+                Dim gv As New DevExpress.XtraGrid.Views.Grid.GridView(gd)
+                Dim sep As New Repository.RepositoryItemComboBox
+                sep.Items.AddRange(New Object() {My.Resources.SpaceSprtr, My.Resources.NewLineSprtr})
+                gd.MainView = gv
+                gd.DataSource = rules
+                gv.OptionsView.ShowGroupPanel = False
+                gv.Columns("Barcode").OptionsColumn.AllowEdit = False
+                gv.Columns("Separator").ColumnEdit = sep
+                dlg.Controls.AddRange(New Control() {gd, New SimpleButton With {.Text = "OK", .DialogResult = DialogResult.OK, .Dock = DockStyle.Bottom}})
+                If dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+                gv.CloseEditor()
+            End Using
+            For i As Integer = 0 To rows.Length - 1
+                Dim s As String = CStr(rules.Rows(i)("Separator") & "")
+                rows(i)("RULE") = If(s = "", "", CInt(Val(rules.Rows(i)("Parts") & "")) & strseparator_2 & s)
+            Next
+            dtscan_barcode.AcceptChanges()
+            filldtScanBarcode_repository()
         Catch ex As Exception
             WriteLogError(LogLocation.Client, ex)
         End Try
