@@ -49,7 +49,8 @@ function TreeMain_FocusedNodeChanged() {
   __doPostBack('', /^(WF|MWSL-)/.test(key) ? 'FillGrid##' : 'FillGrid_EXPLORERMODE##');
 }
 // the workflow grid's context menu acts on its focused row (the instance; a row clicked is focused by the grid's
-// post-back): the pages open in WFProcessWindow
+// post-back): the pages open in WFProcessWindow; a cancel (with its reason) goes by callbackMain, ownership and the
+// priority toggle by Main's page methods, and the grid is filled again (its "REFRESHGRID" callback)
 function ContextMenuWFGrid_ItemClick(name) {
   mnuHideMenus();
   var row = document.querySelector('#GrdWrkFlowMaster tr.dxgvFocusedRow, #GrdWrkFlowMaster tr.dxFocused'), id = row ? row.getAttribute('data-key') : null;
@@ -60,4 +61,8 @@ function ContextMenuWFGrid_ItemClick(name) {
   else if (name == 'WFDocsList') url = 'WFDocsList.aspx?INSTANCEID=' + id + '&FILEID=&FILENAME=';
   else if (name == 'Workflow History') url = 'WF_WorkFlowHistory.aspx?INSTANCEID=' + id + '&FILEID=&FILENAME=';
   if (url) { WFProcessWindow.SetContentUrl(url); WFProcessWindow.Show(); }
+  else if (name == 'Cancel Workflow') { var why = prompt('Reason for cancelling the workflow:'); if (why != null) callbackMain.PerformCallback('CANCELFROMWFGRID##' + id + '##' + why); }
+  else if (name == 'TAKEOWNERSHIP' || name == 'Priority') mnuPage(name == 'Priority' ? 'SetWFPriority' : 'TakeOwnership', { InstanceID: id }).then(function () { GrdWrkFlowMaster.PerformCallback('REFRESHGRID'); });
 }
+// a workflow cancelled from the grid: the grid without it
+window.addEventListener('load', function () { if (window.callbackMain_result == 'CANCELFROMWFGRID') GrdWrkFlowMaster.PerformCallback('REFRESHGRID'); });
