@@ -92,6 +92,10 @@ GO
 INSERT INTO GROUPMASTER (GROUPID, GROUPNAME) VALUES ('GR0000', 'Everyone')
 
 GO
+-- the administrator is in it, as each user who is not read-only (015's update to 10.0 puts the existing ones in it):
+-- a workflow started by everyone (its initiators) is offered to him (WF_GETAVAILABLEWORKFLOWS)
+INSERT INTO USERGROUP (GROUPID, USERID) VALUES ('GR0000', 'UR0001')
+GO
 -- 023 (ProfileSearch): the profile the profile search last used, at first none ("PF-999", any profile).
 INSERT INTO USER_SETTINGS (USERID, TAGCODE, DEFAULTVALUE, CURRENTVALUE) VALUES
 ('UR0000', 'Advance_Search_Profile_Value', 'PF-999', NULL), ('UR0001', 'Advance_Search_Profile_Value', 'PF-999', 'PF-999')

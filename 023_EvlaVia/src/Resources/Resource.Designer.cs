@@ -8239,7 +8239,7 @@ namespace Resources {
         }
         
         /// <summary>
-        ///   Looks up a localized string similar to Process In Progress Id is null.
+        ///   Looks up a localized string similar to Workflow documents.
         /// </summary>
         internal static string WF_Title4 {
             get {
