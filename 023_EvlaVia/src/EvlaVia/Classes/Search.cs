@@ -131,12 +131,15 @@ namespace EvlaVia.Classes
                 dr["SEID"] = f("SEID");
                 dr["OWNERID"] = f("OWNERID");
                 dr["FOLDERHEADERID"] = f("PARENTID");
+                dr["FLAGICON"] = "-1.png";   // the search names no status flag: the grid's no-flag image (images/Flags)
                 if (id.StartsWith("FL"))
                 {
                     string ext = Path.GetExtension(name);
                     dr["EXTENSION"] = ext;
                     dr["TYPE"] = ext.TrimStart('.').ToUpperInvariant();
-                    dr["ICON"] = ext.Length > 1 ? ext.Substring(1).ToLowerInvariant() + ".png" : "others.png";
+                    // as the explorer's rows (ClsGrid): the extension's image where the site has one, else Others.png
+                    string icon = ext.Length > 1 ? ext.Substring(1).ToLowerInvariant() + ".png" : "";
+                    dr["ICON"] = icon != "" && File.Exists(System.Web.HttpContext.Current.Server.MapPath("images\\Folder\\" + icon)) ? icon : "Others.png";
                     if (f("FSIZE") != DBNull.Value)
                     {
                         dr["SIZE"] = Convert.ToDouble(f("FSIZE"));
