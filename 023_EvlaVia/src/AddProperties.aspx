@@ -27,6 +27,17 @@ function MaskChosen(id, name, pattern) {
   v.MASKID = id; f.value = JSON.stringify(v);
   document.getElementById('txtMask').value = name;
 }
+// a user input's data type shows its blocks (Numeric: the format; Text: the values and the mask), a format the boxes it
+// is built from (Currency: digits, decimals and symbol; Fixed Digits: digits and decimals; Percent: decimals), as the
+// code-behind shows them for a saved index
+function ShowBlocks(ids, on) { ids.forEach(function (id) { document.getElementById(id).style.display = on ? 'block' : 'none'; }); }
+function DataTypeChanged(type) { ShowBlocks(['divUserNum'], type == 'Numeric'); ShowBlocks(['divUserText', 'divTextMask'], type == 'Text'); }
+function NumericMaskChanged(mask) {
+  ShowBlocks(['divlblfixed_digit', 'divspnfixed_digits'], mask == 'Currency' || mask == 'Fixed Digits');
+  ShowBlocks(['divlblDecimals', 'divspndecimals'], mask != 'None');
+  ShowBlocks(['divlblCrncySymb', 'divtxtCrncySymb'], mask == 'Currency');
+  document.getElementById('lblfixed_digit').textContent = mask == 'Currency' ? 'Max. Digits:' : 'Fixed Digits:';
+}
 </script></head>
 <body>
 <form id="form1" runat="server">
@@ -39,7 +50,7 @@ function MaskChosen(id, name, pattern) {
     <dx:ASPxLabel ID="ASPxLabel3" runat="server" /><br />
     <dx:ASPxCheckBox ID="chkInheritIndex" runat="server" Text="Inherited" /><dx:ASPxImage ID="ASPxImage2" runat="server" /><br />
     <fieldset><legend><dx:ASPxRadioButton ID="rdgUserInput" runat="server" GroupName="rdgKind" Text="User input" /></legend>
-      <dx:ASPxLabel ID="lblDatatype" runat="server" Text="Data type" /> <dx:ASPxComboBox ID="cmbDataType" runat="server" />
+      <dx:ASPxLabel ID="lblDatatype" runat="server" Text="Data type" /> <dx:ASPxComboBox ID="cmbDataType" runat="server" ClientSideEvents-SelectedIndexChanged="function(){DataTypeChanged(document.getElementById('cmbDataType').value);}" />
       <dx:ASPxCheckBox ID="chkUnqVal" runat="server" Text="Unique values" />
       <div id="divUserText" runat="server">
         <dx:ASPxListBox ID="lstUIProps" runat="server" />
@@ -48,7 +59,7 @@ function MaskChosen(id, name, pattern) {
       </div>
       <div id="divUserNum" runat="server">
         <dx:ASPxLabel ID="ASPxLabel4" runat="server" Text="Format" />
-        <dx:ASPxComboBox ID="cmbNumericMask" runat="server"><Items><dx:ListEditItem Text="None" Value="None" /><dx:ListEditItem Text="Currency" Value="Currency" /><dx:ListEditItem Text="Fixed Digits" Value="Fixed Digits" /><dx:ListEditItem Text="Percent" Value="Percent" /></Items></dx:ASPxComboBox>
+        <dx:ASPxComboBox ID="cmbNumericMask" runat="server" SelectedIndex="0" ClientSideEvents-SelectedIndexChanged="function(){NumericMaskChanged(document.getElementById('cmbNumericMask').value);}"><Items><dx:ListEditItem Text="None" Value="None" /><dx:ListEditItem Text="Currency" Value="Currency" /><dx:ListEditItem Text="Fixed Digits" Value="Fixed Digits" /><dx:ListEditItem Text="Percent" Value="Percent" /></Items></dx:ASPxComboBox>
         <div id="divlblfixed_digit" runat="server"><dx:ASPxLabel ID="lblfixed_digit" runat="server" Text="Digits" /></div>
         <div id="divspnfixed_digits" runat="server"><dx:ASPxSpinEdit ID="spnfixed_digits" runat="server" Number="1" /></div>
         <div id="divlblDecimals" runat="server"><dx:ASPxLabel ID="lblDecimals" runat="server" Text="Decimals" /></div>

@@ -1317,7 +1317,7 @@ namespace EvlaVia
                 evalue.Add(strmaskid);
                 dtype.Add(SqlDbType.Char);
                 nvcharlen.Add(10);
-                rettype.Add((int)ReturnType.RETURNVALUE);
+                rettype.Add((int)ReturnType.BOTH);
                 cols.Add("MASKNAME");
                 evalue.Add(guidstring);
                 dtype.Add(SqlDbType.NVarChar);
