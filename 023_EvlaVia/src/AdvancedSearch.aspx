@@ -86,7 +86,7 @@
     </dx:ASPxGridView>
     <dx:ASPxLabel ID="lblProfsrch" runat="server" />
   </ContentTemplate></asp:UpdatePanel>
-  <dx:ASPxButton ID="btnSaveSearch" runat="server" Text="Save search" OnClick="btnSaveSearch_Click" />
+  <dx:ASPxButton ID="btnSaveSearch" runat="server" Text="Save search" Visible="false" OnClick="btnSaveSearch_Click" />
   <asp:HiddenField ID="HdnFld" runat="server" />
   <dx:ASPxButton ID="btnSearch" runat="server" Text="Search" OnClick="btnSearch_Click" />
   <dx:ASPxButton ID="btnClose" runat="server" Text="Close" AutoPostBack="false" />

@@ -45,9 +45,11 @@
   <asp:UpdatePanel ID="UPFolderSearch" runat="server" UpdateMode="Conditional" OnUnload="UPFolderSearch_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dxtl:ASPxTreeList ID="FolderSearchTree" runat="server" KeyFieldName="ID" ParentFieldName="PARENTID" />
   <asp:UpdatePanel ID="UPSearchTree" runat="server" UpdateMode="Conditional" OnUnload="UPSearchTree_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-  <dxtl:ASPxTreeList ID="SearchTree" runat="server" KeyFieldName="ID" ParentFieldName="PARENTID" />
+  <%-- the saved searches (SSNO#TYPEOFSEARCH, named SSNAME): a click runs one (RefineOrExecute "E": ExecuteSearch, then
+       the result is listed) or opens its criteria ("R": the page of its kind, 0 free, 1 advanced, 2 profile search) --%>
+  <dxtl:ASPxTreeList ID="SearchTree" runat="server" KeyFieldName="SSNO" ParentFieldName="PARENTID" ClientSideEvents-FocusedNodeChanged="function(s, e) { var k = s.closest('li').getAttribute('data-key').split('#'); if (k[0] != 'SS-999') mnuPage('RefineOrExecute', { SID: k[0] }).then(function (r) { if (r == 'R') mnuOpen(['Search', 'AdvancedSearch', 'ProfileSearch'][k[1]] + '.aspx?SID=' + k[0], 'Search'); else mnuPage('ExecuteSearch', { SID: k[0] }).then(UpdateMain); }); }"><Columns><dxtl:TreeListDataColumn FieldName="SSNAME" /></Columns></dxtl:ASPxTreeList>
   <asp:UpdatePanel ID="UPBtnSearch" runat="server" UpdateMode="Conditional" OnUnload="UPBtnSearch_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-  <dx:ASPxButton ID="btnSaveSearchMain" runat="server" Text="Save search" />
+  <dx:ASPxButton ID="btnSaveSearchMain" runat="server" Text="Save search" AutoPostBack="false" ClientSideEvents-Click="function(s, e) { ShowSaveSearch(); }" />
   <dx:ASPxButton ID="btnRefineSearchMain" runat="server" Text="Refine search" />
   <asp:UpdatePanel ID="UpTopFreeSearch" runat="server" UpdateMode="Conditional" OnUnload="UpTopFreeSearch_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <asp:Panel ID="explorerToolbar" runat="server"></asp:Panel>

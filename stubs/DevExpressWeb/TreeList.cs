@@ -224,7 +224,7 @@ namespace DevExpress.Web.ASPxTreeList
                 string handler = ClientSideEvents.FocusedNodeChanged;
                 string post = Page.ClientScript.GetPostBackEventReference(this, "FOCUS");
                 string click = "document.getElementById('" + ClientID + "_FK').value='" + Path(n).Replace("'", "\\'") + "';"
-                    + (string.IsNullOrEmpty(handler) ? post : "(" + handler + ")(this, {});") + "return false;";
+                    + (string.IsNullOrEmpty(handler) ? post + ";" : "(" + handler + ")(this, {});") + "return false;";
                 w.AddAttribute(HtmlTextWriterAttribute.Href, "#");
                 w.AddAttribute(HtmlTextWriterAttribute.Onclick, click);
                 w.RenderBeginTag(HtmlTextWriterTag.A);
