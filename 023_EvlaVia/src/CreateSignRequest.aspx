@@ -37,9 +37,9 @@
           <dx:ASPxCheckBox ID="chkExpiry" runat="server" Text="Expires on" /> <dx:ASPxDateEdit ID="DTExpiry" runat="server" /></td></tr>
         <tr id="tr6" runat="server"><td><dx:ASPxLabel ID="ASPxLabel3" runat="server" Text="Recipients" /></td>
           <td><dx:ASPxButton ID="btnadd" runat="server" Text="Add" AutoPostBack="false" ClientSideEvents-Click="function(){AddRecipient();}" />
-              <dx:ASPxButton ID="btndelete" runat="server" Text="Delete" AutoPostBack="false" />
-              <dx:ASPxButton ID="btnup" runat="server" Text="Up" AutoPostBack="false" />
-              <dx:ASPxButton ID="btndown" runat="server" Text="Down" AutoPostBack="false" />
+              <dx:ASPxButton ID="btndelete" runat="server" Text="Delete" AutoPostBack="false" ClientSideEvents-Click="function(){var i=GRDRecep.GetFocusedRowIndex();if(i>=0)GRDRecep.PerformCallback('DELETEROW|'+i);}" />
+              <dx:ASPxButton ID="btnup" runat="server" Text="Up" AutoPostBack="false" ClientSideEvents-Click="function(){var i=GRDRecep.GetFocusedRowIndex();if(i>0)GRDRecep.PerformCallback('UPROW#'+i);}" />
+              <dx:ASPxButton ID="btndown" runat="server" Text="Down" AutoPostBack="false" ClientSideEvents-Click="function(){var i=GRDRecep.GetFocusedRowIndex();if(i>=0&&i<GRDRecep.GetVisibleRowsOnPage()-1)GRDRecep.PerformCallback('DOWNROW#'+i);}" />
               <dx:ASPxGridView ID="GRDRecep" runat="server" KeyFieldName="RecptID" OnRowInserting="GRDRecep_RowInserting"
                 OnRowValidating="GRDRecep_RowValidating" OnRowUpdating="GRDRecep_OnRowUpdating" OnRowDeleting="GRDRecep_RowDeleting"
                 OnCellEditorInitialize="GRDRecep_CellEditorInitialize" OnCustomCallback="GRDRecep_CustomCallback" OnDataBinding="GRDRecep_DataBinding">
@@ -49,6 +49,7 @@
                   <dx:GridViewDataTextColumn FieldName="RecptEmail" Caption="E-mail" />
                   <dx:GridViewDataTextColumn FieldName="RecptID" Visible="false" />
                 </Columns>
+                <SettingsBehavior AllowSelectSingleRowOnly="true" />
               </dx:ASPxGridView></td></tr>
         <tr><td><dx:ASPxLabel ID="ASPxLabel4" runat="server" Text="Message" /></td><td><dx:ASPxMemo ID="memoMessage" runat="server" /></td></tr>
         <tr id="tr3" runat="server"><td colspan="2"><dx:ASPxLabel ID="ASPxLabel10" runat="server" Text="Notify" /></td></tr>

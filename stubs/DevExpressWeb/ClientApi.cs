@@ -22,12 +22,13 @@ namespace DevExpress.Web
     /// itself (raising DataBinding, where the pages hand it its data) when its rows are first asked for, or before it is shown.</summary>
     public partial class ASPxGridView
     {
-        bool boundNow;
+        bool boundNow, rebinding;
         void EnsureBound()
         {
             if (boundNow || Page == null || !Page.IsPostBack) return;
             boundNow = true;
-            DataBind();
+            rebinding = true;
+            try { DataBind(); } finally { rebinding = false; }
             LoadPostedCells();
         }
         void TakeFocusedRow()   // at Init (GridState.cs)
@@ -37,7 +38,7 @@ namespace DevExpress.Web
             if (Page != null && Page.IsPostBack && int.TryParse(Page.Request.Form[UniqueID + "$FocusedRow"], out i) && i >= 0)
             {
                 FocusedRowIndex = i;
-                if (Selection.Count == 0) Selection.SelectRow(i);
+                if (Selection.Count == 0) { Selection.SelectRow(i); focusSelected = i; }
             }
         }
     }

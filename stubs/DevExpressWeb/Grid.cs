@@ -130,7 +130,7 @@ namespace DevExpress.Web
         readonly ASPxGridView grid;
         internal readonly HashSet<int> rows = new HashSet<int>();
         internal GridViewSelection(ASPxGridView g) { grid = g; }
-        public void SelectRow(int visibleIndex) { rows.Add(visibleIndex); }
+        public void SelectRow(int visibleIndex) { if (grid.SettingsBehavior.AllowSelectSingleRowOnly) rows.Clear(); rows.Add(visibleIndex); }
         public void SelectRowByKey(object keyValue) { int i = grid.FindVisibleIndexByKeyValue(keyValue); if (i >= 0) SelectRow(i); }
         public void UnselectRow(int visibleIndex) { rows.Remove(visibleIndex); }
         public void SetSelection(int visibleIndex, bool selected) { if (selected) SelectRow(visibleIndex); else UnselectRow(visibleIndex); }
@@ -194,7 +194,10 @@ namespace DevExpress.Web
         readonly Dictionary<GridViewColumn, GridViewHeaderTemplateContainer> headers = new Dictionary<GridViewColumn, GridViewHeaderTemplateContainer>();
         Control editForm;
         public ASPxGridView() { Columns = new GridViewColumnCollection { Grid = this }; Selection = new GridViewSelection(this); }
-        public object DataSource { get; set; }
+        object dataSource;
+        // a grid bound again in a post-back makes its automatic columns as its DataBinding handler hands it the data
+        // (the handler reads them next: Main's GrdShare_DataBinding)
+        public object DataSource { get { return dataSource; } set { dataSource = value; if (rebinding) AutoColumns(); } }
         public string DataSourceID { get; set; }
         public string KeyFieldName { get { return ViewState["kf"] as string; } set { ViewState["kf"] = value; } }   // kept across post-backs, as ClientVisible
         public string PreviewFieldName { get; set; }
@@ -202,7 +205,9 @@ namespace DevExpress.Web
         public GridViewColumnCollection Columns { get; }
         public List<GridViewColumn> VisibleColumns { get { return Columns.Where(c => c.Visible).ToList(); } }
         public GridViewSelection Selection { get; }
-        public int FocusedRowIndex { get; set; } = -1;
+        int focusedRow = -1, focusSelected = -1;
+        /// <summary>A row selected because it came back focused (ClientApi.cs) follows the focus the page moves.</summary>
+        public int FocusedRowIndex { get { return focusedRow; } set { if (focusSelected >= 0 && value != focusSelected && Selection.Count == 1 && Selection.IsRowSelected(focusSelected)) Selection.UnselectRow(focusSelected); focusSelected = -1; focusedRow = value; } }
         public int PageIndex { get; set; }
         public int VisibleRowCount { get { if (rows.Count == 0) EnsureBound(); return rows.Count; } }
         public bool AutoGenerateColumns { get; set; } = true;
@@ -246,8 +251,8 @@ namespace DevExpress.Web
 
         public override void DataBind()
         {
+            rows.Clear();   // the old rows go first: the page's DataBinding handler may sort (SortBy) the new ones
             OnDataBinding(EventArgs.Empty);
-            rows.Clear();
             IEnumerable src = DataSource as IEnumerable;
             if (DataSource is DataTable dt) src = dt.DefaultView;
             else if (DataSource is DataSet ds && ds.Tables.Count > 0) src = ds.Tables[0].DefaultView;
@@ -257,11 +262,17 @@ namespace DevExpress.Web
             }
             if (src != null) foreach (object o in src) rows.Add(o);
             Selection.rows.RemoveWhere(i => i >= rows.Count);   // a selected row the new data no longer has is dropped
-            if (Columns.Count == 0 && AutoGenerateColumns && src is DataView dv)
-                foreach (DataColumn c in dv.Table.Columns) Columns.Add(c.DataType == typeof(DateTime) ? (GridViewColumn)new GridViewDataDateColumn(c.ColumnName) : new GridViewDataTextColumn(c.ColumnName));   // a date field gets a date column
+            AutoColumns();
             SortRows();
             CreateTemplates();
             DataBound?.Invoke(this, EventArgs.Empty);
+        }
+
+        void AutoColumns()
+        {
+            var dv = DataSource as DataView ?? (DataSource as DataTable)?.DefaultView ?? ((DataSource as DataSet)?.Tables.Count > 0 ? ((DataSet)DataSource).Tables[0].DefaultView : null);
+            if (Columns.Count == 0 && AutoGenerateColumns && dv != null)
+                foreach (DataColumn c in dv.Table.Columns) Columns.Add(c.DataType == typeof(DateTime) ? (GridViewColumn)new GridViewDataDateColumn(c.ColumnName) : new GridViewDataTextColumn(c.ColumnName));   // a date field gets a date column
         }
 
         void SortRows()
@@ -480,6 +491,7 @@ namespace DevExpress.Web
                     d.Keys[KeyFieldName ?? ""] = key;
                     RowDeleting?.Invoke(this, d);
                     RowDeleted?.Invoke(this, new DevExpress.Web.Data.ASPxDataDeletedEventArgs { AffectedRecords = d.Cancel ? 0 : 1 });
+                    if (handsData) DataBind();   // the grid asks for its data again (the page's handler removed the row from it)
                     break;
             }
         }

@@ -36,7 +36,7 @@ namespace DevExpress.Web
         {
             var values = HttpUtility.ParseQueryString(encodedValues ?? "");
             var check = new ASPxDataValidationEventArgs { IsNewRow = true };
-            foreach (string key in values.AllKeys) if (key != null) check.NewValues[key] = values[key];
+            foreach (string key in values.AllKeys) if (key != null) check.NewValues[key] = values[key] == "" ? null : values[key];   // an emptied editor gives null
             RowValidating?.Invoke(this, check);
             if (check.HasErrors) { refusedValues = values; refused = check; return; }
             var e = new ASPxDataInsertingEventArgs();

@@ -55,8 +55,9 @@ namespace DevExpress.Web
             {
                 GridViewColumn col;
                 try { col = (GridViewColumn)Activator.CreateInstance(Type.GetType((string)c[0], true)); } catch (Exception) { continue; }   // a kind without a plain constructor
-                col.FieldName = (string)c[1]; col.Caption = (string)c[2]; col.Name = (string)c[3]; col.VisibleIndex = (int)c[5];
-                col.Visible = (bool)c[4]; col.Width = Unit.Parse((string)c[6]);
+                col.FieldName = (string)c[1]; col.Caption = (string)c[2]; col.Name = (string)c[3];
+                col.Visible = (bool)c[4]; if (col.Visible || (int)c[5] < 0) col.VisibleIndex = (int)c[5];   // a column hidden by -1 stays so
+                col.Width = Unit.Parse((string)c[6]);
                 if (col is GridViewDataColumn d) d.PropertiesEdit.DisplayFormatString = (string)c[7];
                 Columns.Add(col);
             }

@@ -556,11 +556,11 @@ namespace EvlaVia
                 string n2 = dt.Rows[rowNo - 1]["RecptName"].ToString();
                 string id2 = dt.Rows[rowNo - 1]["RecptID"].ToString();
                 string e2 = dt.Rows[rowNo - 1]["RecptEmail"].ToString();
-                dt.Rows[rowNo - 1]["RecptOrder"] = o1;
+                dt.Rows[rowNo - 1]["RecptOrder"] = o2;
                 dt.Rows[rowNo - 1]["RecptName"] = n1;
                 dt.Rows[rowNo - 1]["RecptID"] = id1 + 1;
                 dt.Rows[rowNo - 1]["RecptEmail"] = e1;
-                dt.Rows[rowNo]["RecptOrder"] = o2;
+                dt.Rows[rowNo]["RecptOrder"] = o1;
                 dt.Rows[rowNo]["RecptName"] = n2;
                 dt.Rows[rowNo]["RecptID"] = id2;
                 dt.Rows[rowNo]["RecptEmail"] = e2;
@@ -585,11 +585,11 @@ namespace EvlaVia
                 string n2 = dt.Rows[rowNo + 1]["RecptName"].ToString();
                 string id2 = dt.Rows[rowNo + 1]["RecptID"].ToString();
                 string e2 = dt.Rows[rowNo + 1]["RecptEmail"].ToString();
-                dt.Rows[rowNo + 1]["RecptOrder"] = o1;
+                dt.Rows[rowNo + 1]["RecptOrder"] = o2;
                 dt.Rows[rowNo + 1]["RecptName"] = n1;
                 dt.Rows[rowNo + 1]["RecptID"] = id1;
                 dt.Rows[rowNo + 1]["RecptEmail"] = e1;
-                dt.Rows[rowNo]["RecptOrder"] = o2;
+                dt.Rows[rowNo]["RecptOrder"] = o1;
                 dt.Rows[rowNo]["RecptName"] = n2;
                 dt.Rows[rowNo]["RecptID"] = id2;
                 dt.Rows[rowNo]["RecptEmail"] = e2;
