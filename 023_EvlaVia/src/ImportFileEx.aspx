@@ -74,6 +74,7 @@ function AttachChosenFiles(input) {
   <asp:UpdatePanel ID="UPFiles" runat="server" UpdateMode="Conditional"><ContentTemplate>
   <dx:ASPxGridView ID="GrdAttachments" runat="server" KeyFieldName="FILEQUEUEID" AutoGenerateColumns="false" OnHtmlRowCreated="GrdAttachments_HtmlRowCreated">
     <ClientSideEvents FocusedRowChanged="function(){__doPostBack('','SelectFile');}" />
+    <SettingsBehavior AllowSelectSingleRowOnly="true" />
     <Columns>
       <dx:GridViewDataTextColumn FieldName="FILENAME" Caption="File" />
       <dx:GridViewDataTextColumn FieldName="FILEQUEUEID" Caption=" "><DataItemTemplate>

@@ -3,11 +3,17 @@
 <%-- unprocessedlist (DEST=<folder> OPERATION=UPLOAD: the imported files whose names the folder holds; other operations:
      copies and moves; DEST=ERROR: the items that failed): the controls its code-behind declares, in their plainest
      working markup, with the events it handles. Each duplicate row offers a new version (with notes), overwrite or keep
-     both; OK posts "Performoverwrite". --%>
+     both; OK posts "Performoverwrite", then closes the window (ShowErrorList) or lists the items that failed. --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>Unprocessed items</title><link rel="stylesheet" href="css/site.css" />
-<script type="text/javascript">function HideProcessWindow() { } if (!parent.OverwriteWndow) parent.OverwriteWndow = { Hide: function () { } };</script></head>
+<script type="text/javascript">function HideProcessWindow() { }
+  // the window closes as the explorer lists its folder again (RefreshGrid hides the window it is in); made in the
+  // explorer's own scope, as it outlives this page
+  if (!parent.OverwriteWndow) parent.OverwriteWndow = { Hide: new parent.Function('if (window.RefreshGrid) RefreshGrid(); else if (window.GeneralWindow) GeneralWindow.Hide();') };
+  // OK done: the items that failed are listed (DEST=ERROR, whose OK closes), else the window closes
+  function ShowErrorList(failed) { if (failed) window.location = 'unprocessedlist.aspx?DEST=ERROR&OPERATION=ERROR'; else parent.OverwriteWndow.Hide(); }
+</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />

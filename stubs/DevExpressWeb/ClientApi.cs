@@ -84,7 +84,7 @@ namespace DevExpress.Web
     form().querySelectorAll('[disabled]').forEach(function (i) { i.disabled = false; });
     dx.all.forEach(function (o) { if (/Grid/.test(o.c.kind)) field(o.c.uid + '$FocusedRow').value = o.GetFocusedRowIndex(); });
   }
-  dx.post = function (target, arg) { field('__EVENTTARGET').value = target || ''; field('__EVENTARGUMENT').value = arg == null ? '' : arg; enableAll(); form().submit(); };
+  dx.post = function (target, arg) { dx.posted = true; field('__EVENTTARGET').value = target || ''; field('__EVENTARGUMENT').value = arg == null ? '' : arg; enableAll(); form().submit(); };
   if (typeof window.__doPostBack != 'function') window.__doPostBack = dx.post;
   function Ctl(c) { this.c = c; this.name = c.name || c.id; for (var k in c.props) this[k] = c.props[k]; }
   Ctl.prototype = {
@@ -134,7 +134,7 @@ namespace DevExpress.Web
       var ev = o.c.events;
       if (!o.c.enabled) o.SetEnabled(false);   // ClientEnabled = false
       if (e.tagName == 'SELECT' && !e.multiple && e.size < 2 && !e.querySelector('option[selected]')) e.selectedIndex = -1;   // a list with no value set has none chosen (the browser's first option is none)
-      if (/Grid/.test(o.c.kind)) e.addEventListener('click', function (x) { var r = x.target.closest('tr[data-key]'); if (!r) return; var i = o.rows().indexOf(r); o.SetFocusedRowIndex(i); o.raise('FocusedRowChanged'); o.raise('RowClick', { visibleIndex: i }); }, true);   // before the row's own post-back, which carries it
+      if (/Grid/.test(o.c.kind)) e.addEventListener('click', function (x) { var r = x.target.closest('tr[data-key]'); if (!r) return; var i = o.rows().indexOf(r); o.SetFocusedRowIndex(i); dx.posted = false; o.raise('FocusedRowChanged'); o.raise('RowClick', { visibleIndex: i }); if (dx.posted && !x.target.closest('input,a,button,select')) x.stopPropagation(); }, true);   // before the row's own post-back, which carries it (and which a post-back of the handlers replaces)
       ['ValueChanged', 'TextChanged', 'CheckedChanged', 'SelectedIndexChanged'].forEach(function (n) { if (ev[n]) e.addEventListener('change', function () { o.raise(n, { processOnServer: false }); }); });
       // a button's Click runs in the page's global scope (its inline onclick would see the form's fields under the controls' names)
       if (ev.Click && /Button/.test(o.c.kind)) e.onclick = function (x) { var a = o.raise('Click', { processOnServer: e.type == 'submit' }); if (!a.processOnServer) x.preventDefault(); };

@@ -26,8 +26,10 @@ namespace DevExpress.Web
         {
             rows.Clear();
             foreach (DataRowView v in ((DataTable)kept[0]).DefaultView) rows.Add(v);
+            int posted = FocusedRowIndex;   // the row the browser focused (ClientApi.cs) is newer than the kept one
             foreach (int i in (int[])kept[1]) Selection.SelectRow(i);
             FocusedRowIndex = (int)kept[2];
+            if (posted >= 0 && posted != FocusedRowIndex && posted < rows.Count) { Selection.SelectRow(posted); FocusedRowIndex = posted; }
             boundNow = true;   // its rows are here: the post-back does not bind it again (ClientApi.cs)
             CreateTemplates();
         }
