@@ -38,9 +38,9 @@ Partial Module MainModule
     Const ERROR_NOT_CONNECTED As Long = 2250
     Private Declare Function WNetGetConnection Lib "mpr.dll" Alias "WNetGetConnectionA" (ByVal lpszLocalName As String, ByVal lpszRemoteName As System.Text.StringBuilder, ByRef cbRemoteName As Integer) As Integer
     Public Cl_En As CultureInfo = GalbeRio.ModMain.Cl_En
-    Private oGdPictureImaging As GdPicture10.GdPictureImaging
-    Private oGDPViewver As GdPicture10.GdViewer
-    Private InputPDF As GdPicture10.GdPicturePDF
+    Private oGdPictureImaging As New GdPicture10.GdPictureImaging
+    Private oGDPViewver As New GdPicture10.GdViewer
+    Private InputPDF As New GdPicture10.GdPicturePDF
 
 
     Public Function copyDirectory(ByVal Src As String, ByVal Dst As String, Optional callFromBackup As Boolean = False) As Boolean

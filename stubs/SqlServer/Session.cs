@@ -127,7 +127,8 @@ namespace SqlServerStandIn
             Conn.CreateFunction("tsql_dblist", () => "[" + string.Join(",", Directory.GetFiles(Program.DataDir, "*.db").Select(x => "\"" + Path.GetFileNameWithoutExtension(x) + "\"")) + "]");
             Conn.CreateFunction("tsql_db_id", (string n) => { var l = Directory.GetFiles(Program.DataDir, "*.db").Select(Path.GetFileNameWithoutExtension).ToList(); int i = l.FindIndex(x => x.Equals(n, StringComparison.OrdinalIgnoreCase)); return i < 0 ? null : (object)(long)(i + 1); });
             Conn.CreateFunction("tsql_db_name", (long i) => Directory.GetFiles(Program.DataDir, "*.db").Select(Path.GetFileNameWithoutExtension).ElementAtOrDefault((int)i - 1));
-            Conn.CreateFunction("tsql_dbfile", (string n) => Path.Combine(Program.DataDir, n + ".db"));
+            // A database's file as SQL Server names it: a Windows path, which the callers cut at its '\' (MONO_IOMAP maps it back).
+            Conn.CreateFunction("tsql_dbfile", (string n) => Path.Combine(Program.DataDir, n + ".db").Replace('/', '\\'));
             Fn.Register(Conn);
             Conn.CreateCollation("NOCASE", (a, b) => string.Compare(a, b, StringComparison.OrdinalIgnoreCase));
             Exec("PRAGMA journal_mode=WAL");

@@ -1,0 +1,83 @@
+Imports System.Data.SqlClient
+Imports DevExpress.XtraEditors
+Imports Microsoft.Win32
+Imports Server_Application
+
+' The first-run setup wizard (frmSetup, then setupStatus) on an existing SQL Server instance, as a user gives it.
+<Collection("db")>
+Public Class SetupTests
+    Private Const ServerKey As String = "Software\Melranex\DVSB\Server"
+    Private ReadOnly fx As SqlServerFixture
+
+    Public Sub New(fx As SqlServerFixture)
+        Me.fx = fx
+        For Each v As String In {"InstallDBbyUs", "SAPwd", "Adminpwd", "SQLInstanceName", "DBName", "DBExists", "DocsLocation", "FileStreamExist", "DVSBSa", "DBUser"}
+            fx.SetRegistry(Registry.LocalMachine, ServerKey, v, "")
+        Next
+    End Sub
+
+    Private Shared Sub Press(ByVal f As Form, ByVal caption As String)
+        Boxes.Find(Of DevExpress.XtraWizard.WizardControl)(f, "setupWC").Controls.OfType(Of Panel).SelectMany(Function(p) p.Controls.OfType(Of Button)).First(Function(b) b.Text = caption).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    ' An empty database picked on the instance: Finish fills it (tables, procedures, the icons of DefaultFiles, ADMIN
+    ' with the password typed), stores the settings and the status window says it worked.
+    <Fact>
+    Public Sub FinishOnAnExistingInstanceFillsTheEmptyDatabase()
+        SqlServerFixture.Scalar("CREATE DATABASE SETUPDB")
+        Dim saved As Object() = {M("connectionString"), M("objDB"), JalraVex.mainmodule.ConnectionString}
+        Dim status As String = ""
+        ' Setup reads DefaultFiles beside the program (Application.StartupPath), here the test host's folder: the copy
+        ' the 014 build put beside this test is placed there for the run.
+        Dim built As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DefaultFiles"), files As String = Path.Combine(Application.StartupPath, "DefaultFiles")
+        Dim own As Boolean = Directory.Exists(built) AndAlso Not Directory.Exists(files)
+        If own Then My.Computer.FileSystem.CopyDirectory(built, files)
+        Try
+            Dim f As New frmSetup
+            f.Show()
+            Application.DoEvents()
+            Boxes.Find(Of TextEdit)(f, "txtDocsLoc").Text = Path.GetTempPath()
+            Boxes.Find(Of RadioGroup)(f, "rgdatabaseExistInstance").SelectedIndex = 0
+            Boxes.Find(Of TextEdit)(f, "txtInstanceName").Text = "127.0.0.1\MELRANEX," & SqlServerFixture.Port
+            Boxes.Find(Of TextEdit)(f, "txtpwd").Text = "x"
+            Boxes.Find(Of TextEdit)(f, "txtDBUser").Text = "sa"
+            Boxes.Find(Of HyperLinkEdit)(f, "hyVerifyPwd").ShowBrowser()
+            Boxes.Find(Of GridLookUpEdit)(f, "ledatabase").EditValue = "SETUPDB"
+            Boxes.Find(Of TextEdit)(f, "txtDOCSSApwd").Text = "Admin#2024x"
+            Boxes.Find(Of TextEdit)(f, "txtReDOCSSApwd").Text = "Admin#2024x"
+            Using b As New Boxes
+                ' The status window is watched until its work ends (its thread shows each step on the window's own thread).
+                b.On(Of setupStatus)(Sub(s)
+                                         Dim t As New Timer With {.Interval = 100}, deadline As Date = Now.AddMinutes(3)
+                                         AddHandler t.Tick, Sub()
+                                                                status = String.Join(",", {"lblSuccess", "lblFail", "lblSqlFail"}.Where(Function(n) Boxes.Find(Of LabelControl)(s, n).Visible))
+                                                                If status = "" AndAlso Now < deadline Then Return
+                                                                t.Dispose()
+                                                                ' OK after a failure ends the program: the window is closed instead.
+                                                                If status = "lblSuccess" Then Boxes.Find(Of SimpleButton)(s, "btnOk").PerformClick() Else s.Close()
+                                                            End Sub
+                                         t.Start()
+                                     End Sub)
+                Press(f, "Next >")
+                Press(f, "Finish")
+            End Using
+            f.Dispose()
+        Finally
+            If own Then Directory.Delete(files, True)
+            M("connectionString") = saved(0)
+            M("objDB") = saved(1)
+            JalraVex.mainmodule.ConnectionString = CStr(saved(2))
+        End Try
+        Assert.Equal("lblSuccess", status)
+        Dim key As RegistryKey = Registry.LocalMachine.OpenSubKey(ServerKey)
+        Assert.Equal({"127.0.0.1\MELRANEX," & SqlServerFixture.Port, "SETUPDB", "False"}, {"SQLInstanceName", "DBName", "InstallDBbyUs"}.Select(Function(n) CStr(key.GetValue(n))))
+        Using c As New SqlConnection(SqlServerFixture.ConnectionString.Replace("Initial Catalog=DVSB", "Initial Catalog=SETUPDB"))
+            c.Open()
+            Dim q = Function(sql As String) New SqlCommand(sql, c).ExecuteScalar()
+            Assert.Equal(GalbeRio.ModMain.EncryptString("Admin#2024x", "1m22vvv5"), q("SELECT PASSWARD FROM USERMASTER WHERE USERID='UR0001'"))
+            Assert.Equal(1, CInt(q("SELECT COUNT(*) FROM sys.procedures WHERE name='NEWFILE'")))
+            Assert.Equal("F,D", String.Join(",", {1, 2}.Select(Function(i) CStr(q("SELECT ICONTYPE FROM ICONMASTER WHERE ICONID=" & i)))))
+        End Using
+    End Sub
+End Class
