@@ -38,6 +38,23 @@ using (var c = new SqlConnection(cs.ConnectionString))
         var admin = new SqlCommand("USE [" + db.Replace("]", "]]") + "]; UPDATE USERMASTER SET PASSWARD=@p WHERE USERID='UR0001'", c);
         admin.Parameters.AddWithValue("@p", Enc(adminPwd));
         admin.ExecuteNonQuery();
+        // Setup's icon step (setupStatus.Default_xmlIcon): the folder ('F') and cabinet ('D') icons of 014's DefaultFiles
+        // into ICONMASTER, in its order; the server numbers them (1 is the default folder icon).
+        string icons = Path.Combine(src, "DefaultFiles");
+        var files = new System.Collections.Generic.List<string[]> { new[] { @"FOLDERICON/Folder01.gif", "F" }, new[] { @"CABINETICON/Cabinet01.gif", "D" } };
+        foreach (var d in new[] { new[] { "FOLDERICON", "F" }, new[] { "CABINETICON", "D" }, new[] { "CABINETICON10.7", "D" }, new[] { "FOLDERICON10.7", "F" } })
+        {
+            var pngs = Directory.GetFiles(Path.Combine(icons, d[0]), "*.png");
+            System.Array.Sort(pngs);
+            foreach (var f in pngs) files.Add(new[] { f, d[1] });
+        }
+        foreach (var f in files)
+        {
+            var icon = new SqlCommand("INSERT ICONMASTER (ICON,ICONTYPE) VALUES (@ICO,@T)", c);
+            icon.Parameters.AddWithValue("@ICO", File.ReadAllBytes(Path.Combine(icons, f[0])));
+            icon.Parameters.AddWithValue("@T", f[1]);
+            icon.ExecuteNonQuery();
+        }
         System.Console.WriteLine("database " + db + " created");
     }
 }
@@ -57,6 +74,8 @@ key.SetValue("InstallDBbyUs", "True");
 key.SetValue("FileStreamExist", "True");
 // The language the installer was run in (the alert service, 002, starts its timers only when it is set).
 key.SetValue("LNCULTURE", "en-US");
+// Service-down alerts on, as setup's installer (014 fmrser) leaves them: the alert service (002) reads it at each check.
+if (key.GetValue("SendServiceAlert") == null) key.SetValue("SendServiceAlert", "True");
 // The OCR service on, as setup's installer (014 fmrser) leaves it: Start all starts it then.
 if (key.GetValue("OCRService") == null) key.SetValue("OCRService", "True");
 // The alert service (002) restarts a stuck OCR service when this is set; setup (014 fmrser) writes it "TRUE".

@@ -1,6 +1,8 @@
 #!/usr/bin/env bash
 # Starts the SQL Server stand-in (stubs/SqlServer) on 127.0.0.1, creates the database from 014's scripts the way
-# setup does and sets the registry values the programs read under Mono. Usage: scripts/sqlserver.sh [start|stop]
+# setup does and sets the registry values the programs read under Mono. Usage: scripts/sqlserver.sh [start|stop|instance]
+# ("instance": the stand-in alone, as an existing SQL Server instance with the empty database DVSB_DB that the Server
+# Manager's setup wizard fills; no tables, no registry values).
 # Settings (environment): SQLSTANDIN_PORT (14333), SQLSTANDIN_DATA (~/.dvsb-sqlserver), DVSB_DB (DVSB),
 # DVSB_DOCS (~/DVSB Data), DVSB_SAPWD (standin), DVSB_ADMINPWD (admin: the administrator ADMIN's password), DVSB_BACKUP (~/DVSB Backup, the scheduled backup's folder).
 set -e
@@ -22,6 +24,11 @@ if ! listening; then
   echo $! >"$data/server.pid"
   for i in $(seq 1 100); do listening && break; sleep 0.1; done
   listening || { cat "$data/server.log"; exit 1; }
+fi
+if [ "$1" = "instance" ]; then
+  csharp -r:System.Data.dll -e 'var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + System.Environment.GetEnvironmentVariable("SQLSTANDIN_PORT") + ";User ID=sa;Password=" + System.Environment.GetEnvironmentVariable("DVSB_SAPWD") + ";Encrypt=True;TrustServerCertificate=True"); c.Open(); var n = new System.Data.SqlClient.SqlCommand("IF DB_ID(@n) IS NULL EXEC(N'"'"'CREATE DATABASE '"'"' + QUOTENAME(@n))", c); n.Parameters.AddWithValue("@n", System.Environment.GetEnvironmentVariable("DVSB_DB")); n.ExecuteNonQuery();' >/dev/null
+  echo "SQL Server stand-in on 127.0.0.1,$SQLSTANDIN_PORT with the empty database $DVSB_DB (data in $data)"
+  exit 0
 fi
 galbe="$root/004_GalbeRio/src/bin/Debug/net48"
 [ -f "$galbe/GalbeRio.dll" ] || dotnet build "$root/004_GalbeRio/src/GalbeRio.vbproj" -v q -nologo

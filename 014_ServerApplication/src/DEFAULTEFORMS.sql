@@ -27,11 +27,13 @@ INSERT INTO ADSETTINGS (ADENABLED) VALUES (0)
 
 GO
 -- Tags read at start: NFR (014 frmLogin), EFORMS (014 IsRegister updates it), ROOTNODE (the vault's root node: 055's
--- tree and look-in box, 014, 039), OUQUERY (039).
+-- tree and look-in box, 014, 039), OUQUERY (039), OCRINPROCESS (the file the OCR service works on: 042 sets and clears
+-- it, 002 reads it at each check).
 INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('NFR', 'FALSE')
 INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('EFORMS', '')
 INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('ROOTNODE', 'Repository')
 INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('OUQUERY', '-1')
+INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL, TAGPARAM) VALUES ('OCRINPROCESS', 'FALSE', NULL)
 
 GO
 -- 019: the mail account and alert settings (TAGCATEGORY 0) that RefreshEmailAlertFlags and the services read. A fresh
