@@ -76,6 +76,8 @@ namespace SqlServerStandIn
                         }
                     case "datetime": case "date": case "smalldatetime": case "datetime2": case "datetimeoffset":
                         {
+                            // An empty string is SQL Server's first day, 1900-01-01.
+                            if (v is string e && e.Trim() == "") return new DateTime(1900, 1, 1).ToString(Values.DateFmt, Inv);
                             if (!Values.TryDate(v, out var dt)) throw new FormatException();
                             if (b == "date") dt = dt.Date;
                             return dt.ToString(Values.DateFmt, Inv);
