@@ -24,10 +24,11 @@ namespace DevExpress.XtraBars.Ribbon
 
     public class GalleryItem
     {
-        bool check;
+        bool check; Image image;
         public GalleryItem() { }
         public GalleryItem(Image image, string caption, string description) { Image = image; Caption = caption; Description = description; }
-        public Image Image { get; set; }
+        // a new picture is laid out (its size may differ: a turned page) and drawn at once
+        public Image Image { get => image; set { if (image == value) return; image = value; GalleryGroup?.Gallery?.Invalidate(); } }
         public string Caption { get; set; } = "";
         public string Description { get; set; }
         public string Hint { get; set; }
@@ -210,7 +211,8 @@ namespace DevExpress.XtraBars.Ribbon
             client = c;
             if (c.Parent != this) Controls.Add(c);
             c.AllowDrop = AllowDrop;
-            c.MouseDown += (s, e) => { var p = ToOwner(e); down = p.Location; var h = CalcHitInfo(p.Location); marquee = Gallery.AllowMarqueeSelection && !h.InGalleryItem; downItem = null; if (e.Button == MouseButtons.Left && h.InGalleryItem && !h.GalleryItem.Checked) { downItem = h.GalleryItem; Select(downItem); } OnMouseDown(p); };
+            // a click on the gallery takes the keyboard focus (its items are then moved through with the keys)
+            c.MouseDown += (s, e) => { if (CanFocus) Focus(); var p = ToOwner(e); down = p.Location; var h = CalcHitInfo(p.Location); marquee = Gallery.AllowMarqueeSelection && !h.InGalleryItem; downItem = null; if (e.Button == MouseButtons.Left && h.InGalleryItem && !h.GalleryItem.Checked) { downItem = h.GalleryItem; Select(downItem); } OnMouseDown(p); };
             c.MouseMove += (s, e) => OnMouseMove(ToOwner(e));
             c.MouseUp += (s, e) => { var p = ToOwner(e); ClientMouseUp(p); OnMouseUp(p); };
             c.MouseDoubleClick += (s, e) => { var h = CalcHitInfo(ToOwner(e).Location); if (h.InGalleryItem) Gallery.RaiseDoubleClick(h.GalleryItem); OnDoubleClick(e); };

@@ -255,7 +255,8 @@ namespace DevExpress.XtraWizard
         string description = "";
         public string DescriptionText { get => description; set { description = value; Owner?.UpdateHeader(); } }
     }
-    public class CompletionWizardPage : BaseWizardPage { }
+    // the callers take the completion page for a wizard page (they cast it and read its Name); it shows no interior header
+    public class CompletionWizardPage : WizardPage { }
 
     public class WizardPageChangingEventArgs : EventArgs
     {
@@ -352,7 +353,7 @@ namespace DevExpress.XtraWizard
         {
             title.Text = selected?.Text ?? "";
             desc.Text = (selected as WizardPage)?.DescriptionText ?? "";
-            header.Visible = selected is WizardPage;
+            header.Visible = selected is WizardPage && !(selected is CompletionWizardPage);
             var last = Pages.IndexOf(selected) == Pages.Count - 1;
             back.Enabled = Pages.IndexOf(selected) > 0;
             next.Text = last ? "Finish" : "Next >";

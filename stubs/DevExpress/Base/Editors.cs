@@ -363,7 +363,8 @@ namespace DevExpress.XtraEditors
             form.Controls.Add(content);
             form.Location = PointToScreen(new Point(0, Height));
             form.Show(FindForm());
-            content.Focus();
+            // the keyboard focus stays in the editor's box while its list is open: typed text goes there, the list's keys on to it
+            FocusInner();
             Application.Idle += CloseWhenHidden;
             Properties.RaisePopup(this);
         }
@@ -385,6 +386,17 @@ namespace DevExpress.XtraEditors
         }
         protected virtual void AcceptPopupValue(object value) => ChangeEditValue(value, true);
         public void CancelPopup() => ClosePopup(PopupCloseMode.Cancel);
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            if (IsPopupOpen && PopupKey(e.KeyCode)) { e.Handled = true; return; }
+            base.OnKeyDown(e);
+        }
+        // a key for the open list: Enter takes its value, Escape closes it, the arrows move in it
+        protected virtual bool PopupKey(Keys key)
+        {
+            if (key == Keys.Enter) ClosePopup(); else if (key == Keys.Escape) CancelPopup(); else return false;
+            return true;
+        }
         public event CancelEventHandler QueryPopUp { add => Properties.QueryPopUp += value; remove => Properties.QueryPopUp -= value; }
         public event EventHandler Popup { add => Properties.Popup += value; remove => Properties.Popup -= value; }
         public event CloseUpEventHandler CloseUp { add => Properties.CloseUp += value; remove => Properties.CloseUp -= value; }
@@ -420,6 +432,12 @@ namespace DevExpress.XtraEditors
         // an item picked in the drop-down is a change of the selected index, as a key or typed text is
         protected override void AcceptPopupValue(object value) { var old = SelectedIndex; base.AcceptPopupValue(value); if (old != SelectedIndex) RaiseSelected(); }
         protected override Control CreatePopupContent() => list = MakeList(ItemList, SelectedIndex, Properties.DropDownRows);
+        protected override bool PopupKey(Keys key)
+        {
+            if (key != Keys.Up && key != Keys.Down) return base.PopupKey(key);
+            var i = list.SelectedIndex + (key == Keys.Down ? 1 : -1); if (i >= 0 && i < list.Items.Count) list.SelectedIndex = i;
+            return true;
+        }
         protected internal override object PopupResult() => list != null && list.SelectedIndex >= 0 ? ItemValue(list.SelectedIndex) : EditValue;
         protected override void OnBoxTextChanged()
         {
@@ -489,6 +507,13 @@ namespace DevExpress.XtraEditors
         }
         protected override void OnLeave(EventArgs e) { AcceptText(); base.OnLeave(e); }
         protected override void OnValidating(CancelEventArgs e) { AcceptText(); base.OnValidating(e); }
+        internal bool picked;   // a row chosen in the open list (a click, the arrow keys)
+        // text typed into the box while no row was chosen in the list: the list closes with it, as the editor's validation takes it
+        internal bool TakeTypedText()
+        {
+            if (picked || Properties.TextEditStyle != TextEditStyles.Standard || Properties.ReadOnly || box.Text == DisplayText) return false;
+            AcceptText(); return true;
+        }
         void AcceptText()
         {
             if (Properties.TextEditStyle != TextEditStyles.Standard || Properties.ReadOnly || box.Text == DisplayText) return;
@@ -527,11 +552,19 @@ namespace DevExpress.XtraEditors
                 if (r == sel) it.Selected = it.Focused = true;
             }
             view.Size = new Size(w, Math.Max(Math.Min(l.Count, p.DropDownRows) * (Font.Height + 4) + (p.ShowHeader ? 26 : 6), 40));
+            picked = false; view.MouseDown += (s, e) => picked = true;
             view.MouseClick += (s, e) => ClosePopup();
             view.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) ClosePopup(); else if (e.KeyCode == Keys.Escape) CancelPopup(); };
             return view;
         }
-        protected internal override object PopupResult() => view != null && view.SelectedItems.Count > 0 ? Properties.GetDataSourceValue(Properties.ValueMember, (int)view.SelectedItems[0].Tag) : EditValue;
+        protected override bool PopupKey(Keys key)
+        {
+            if (key != Keys.Up && key != Keys.Down) return base.PopupKey(key);
+            var i = (view.SelectedIndices.Count > 0 ? view.SelectedIndices[0] : -1) + (key == Keys.Down ? 1 : -1);
+            if (i >= 0 && i < view.Items.Count) { view.Items[i].Selected = view.Items[i].Focused = true; view.Items[i].EnsureVisible(); }
+            picked = true; return true;
+        }
+        protected internal override object PopupResult() => TakeTypedText() ? EditValue : view != null && view.SelectedItems.Count > 0 ? Properties.GetDataSourceValue(Properties.ValueMember, (int)view.SelectedItems[0].Tag) : EditValue;
     }
 
     public class DateEdit : PopupBaseEdit

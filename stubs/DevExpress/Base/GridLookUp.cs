@@ -57,10 +57,20 @@ namespace DevExpress.XtraEditors
             if (i >= 0) p.PopupView.FocusedRowHandle = i;
             p.PopupView.Click += (s, e) => ClosePopup();
             grid.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) ClosePopup(); };
+            picked = false; grid.Dgv.MouseDown += (s, e) => picked = true;
             return grid;
+        }
+        protected override bool PopupKey(Keys key)
+        {
+            if (key != Keys.Up && key != Keys.Down) return base.PopupKey(key);
+            var v = Properties.PopupView; var h = v.FocusedRowHandle + (key == Keys.Down ? 1 : -1);
+            if (h >= 0 && h < v.RowCount) v.FocusedRowHandle = h;
+            picked = true; return true;
         }
         protected internal override object PopupResult()
         {
+            // the list's row of a typed value becomes its chosen row
+            if (TakeTypedText()) { var i = ItemIndex; if (i < 0) return EditValue; Properties.PopupView.FocusedRowHandle = i; }
             var row = Properties.PopupView.GetRow(Properties.PopupView.FocusedRowHandle);
             return row == null ? EditValue : ListHelper.Value(row, Properties.ValueMember);
         }

@@ -208,6 +208,8 @@ namespace DevExpress.XtraGrid.Views.Base
             if (row is DataRowView drv) { if (drv.Row.Table.Columns.Contains(column.FieldName)) drv.Row[column.FieldName] = value ?? DBNull.Value; else return; }
             else { var p = TypeDescriptor.GetProperties(row)[column.FieldName]; if (p == null || p.IsReadOnly) return; p.SetValue(row, value is DBNull ? null : value); }
             if (IsMain && h < Dgv.Rows.Count) Dgv.InvalidateRow(h);
+            // the open editor of that cell shows the value set into it (and so posts it, not its old text, when it closes)
+            if (editor != null && h == editRow && column.FieldName == editCol?.FieldName) editor.EditValue = value;
             RaiseCellValueChanged(new CellValueChangedEventArgs(h, column, value));
         }
         public void SetFocusedRowCellValue(string fieldName, object value) => SetRowCellValue(FocusedRowHandle, fieldName, value);
@@ -350,6 +352,8 @@ namespace DevExpress.XtraGrid.Views.Base
             d.EditingControlShowing += (s, e) => { if (GridControl?.MainViewCore == this) ShownEditor?.Invoke(this, EventArgs.Empty); };
             d.Scroll += (s, e) => { if (editor != null) CloseInplace(true); };
             d.MouseDown += (s, e) => { if (editor != null) CloseInplace(true); };
+            // the editor closes and posts its value when the focus leaves the grid (another control, a button clicked)
+            GridControl.Leave += (s, e) => { if (GridControl?.MainViewCore == this && editor != null) CloseInplace(true); };
             d.CellValueChanged += (s, e) =>
             {
                 if (GridControl?.MainViewCore != this || GridControl.Binding || e.RowIndex < 0 || e.ColumnIndex < 0) return;
@@ -408,9 +412,12 @@ namespace DevExpress.XtraGrid.Views.Base
                 // a picture column's bytes (an image file in a varbinary column) are shown as the picture
                 else if (v is byte[] b && d.Columns[e.ColumnIndex] is DataGridViewImageColumn)
                 { try { e.Value = Image.FromStream(new System.IO.MemoryStream(b)); } catch (ArgumentException) { e.Value = null; } e.FormattingApplied = true; }
+                // an empty picture cell shows nothing (Mono draws a null picture as its missing-image sign)
+                else if ((v == null || v is DBNull) && d.Columns[e.ColumnIndex] is DataGridViewImageColumn) { e.Value = NoPicture; e.FormattingApplied = true; }
                 FormatCell(e.RowIndex, col, e.CellStyle, v);
             };
         }
+        static readonly Image NoPicture = new Bitmap(1, 1);
         void CommitCheck(DataGridView d)
         {
             var c = d.CurrentCell;
