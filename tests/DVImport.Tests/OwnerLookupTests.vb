@@ -41,7 +41,7 @@ Public Class OwnerLookupTests
     Public Sub TheOwnerLookupOpensAndTheEntryPickedIsFiled()
         Dim a As String = Path.Combine(Path.GetTempPath(), "owner-" & Guid.NewGuid.ToString("N") & ".txt")
         File.WriteAllText(a, "owner memo")
-        Dim errors As New List(Of Exception)
+        Dim errors As New List(Of Exception), owner As Object = Nothing
         Dim onError As Threading.ThreadExceptionEventHandler = Sub(s, e) errors.Add(e.Exception)
         Using c As New SqlClient.SqlConnection(SqlServerFixture.ConnectionString)
             c.Open()
@@ -74,15 +74,18 @@ Public Class OwnerLookupTests
                                            End Sub)
                 Call New clsIPC().MessageParse("SENDTODVSB?" & a)
             End Using
+            owner = SqlServerFixture.Scalar("SELECT MAX(PROPERTYVALUE) FROM FILEPROPERTIES WHERE PROPERTYID='PP0098' AND FILEID IN (SELECT FILEID FROM CONTAINER WHERE FILENAME=@p0)", Path.GetFileName(a))
         Finally
             RemoveHandler Application.ThreadException, onError
             Using c As New SqlClient.SqlConnection(SqlServerFixture.ConnectionString)
                 c.Open()
-                SqlServerFixture.Exec(c, "DELETE FROM PROFILEPROPERTIES WHERE PROPERTYID='PP0098'")
-                SqlServerFixture.Exec(c, "DELETE FROM PROPERTIES WHERE PROPERTYID='PP0098'")
+                For Each sql As String In {"DELETE FROM FILEPROPERTIES WHERE FILEID IN (SELECT FILEID FROM CONTAINER WHERE FILENAME=@p0)", "DELETE FROM CONTAINER WHERE FILENAME=@p0",
+                                           "DELETE FROM PROFILEPROPERTIES WHERE PROPERTYID='PP0098'", "DELETE FROM PROPERTIES WHERE PROPERTYID='PP0098'"}
+                    SqlServerFixture.Exec(c, sql, Path.GetFileName(a))
+                Next
             End Using
         End Try
         Assert.Empty(errors)
-        Assert.Equal("GR0001", SqlServerFixture.Scalar("SELECT MAX(PROPERTYVALUE) FROM FILEPROPERTIES WHERE PROPERTYID='PP0098' AND FILEID IN (SELECT FILEID FROM CONTAINER WHERE FILENAME=@p0)", Path.GetFileName(a)))
+        Assert.Equal("GR0001", owner)
     End Sub
 End Class
