@@ -336,6 +336,8 @@ namespace DevExpress.XtraEditors
         {
             box.Click += (s, e) => { if (Properties.TextEditStyle != TextEditStyles.Standard && Properties.ShowDropDown != ShowDropDown.Never && !Properties.ReadOnly) ShowPopup(); };
             box.KeyDown += (s, e) => { if ((e.Alt && e.KeyCode == Keys.Down) || e.KeyCode == Keys.F4) { ShowPopup(); e.Handled = true; } };
+            // while the list is open, Enter and Escape are its keys (a grid holding the editor does not take them)
+            box.PreviewKeyDown += (s, e) => { if (IsPopupOpen && (e.KeyCode == Keys.Enter || e.KeyCode == Keys.Escape)) e.IsInputKey = true; };
         }
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemPopupBase();
         public new RepositoryItemPopupBase Properties => (RepositoryItemPopupBase)base.Properties;

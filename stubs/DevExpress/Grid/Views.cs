@@ -221,10 +221,11 @@ namespace DevExpress.XtraGrid.Views.Base
             if (row is DataRow dr) return dr.Table.Columns.Contains(column.FieldName) && dr.RowState != DataRowState.Deleted ? dr[column.FieldName] : null;
             return TypeDescriptor.GetProperties(row)[column.FieldName]?.GetValue(row);
         }
-        internal string DisplayText(int listIndex, GridColumn column, object value)
+        internal string DisplayText(int listIndex, GridColumn column, object value, RepositoryItem item = null)
         {
             if (column == null) return value?.ToString() ?? "";
-            string t = column.DisplayFormat.FormatString.Length > 0 ? column.DisplayFormat.GetDisplayText(value) : column.ColumnEdit != null ? column.ColumnEdit.GetDisplayText(value) : value == null || value is DBNull ? "" : Convert.ToString(value);
+            item = item ?? column.ColumnEdit;
+            string t = column.DisplayFormat.FormatString.Length > 0 ? column.DisplayFormat.GetDisplayText(value) : item != null ? item.GetDisplayText(value) : value == null || value is DBNull ? "" : Convert.ToString(value);
             var e = new CustomColumnDisplayTextEventArgs(listIndex, column, value, t);
             CustomColumnDisplayText?.Invoke(this, e);
             return e.DisplayText;
@@ -408,7 +409,7 @@ namespace DevExpress.XtraGrid.Views.Base
                 var col = Columns.ForDgv(d.Columns[e.ColumnIndex]); if (col == null) return;
                 object v = e.Value;
                 if (!(d.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn) && !(d.Columns[e.ColumnIndex] is DataGridViewImageColumn))
-                { e.Value = DisplayText(GetDataSourceRowIndex(e.RowIndex), col, v); e.FormattingApplied = true; }
+                { e.Value = DisplayText(GetDataSourceRowIndex(e.RowIndex), col, v, EditorFor(e.RowIndex, col, false)); e.FormattingApplied = true; }   // the cell's own editor (a user lookup) gives its text
                 // a picture column's bytes (an image file in a varbinary column) are shown as the picture
                 else if (v is byte[] b && d.Columns[e.ColumnIndex] is DataGridViewImageColumn)
                 { try { e.Value = Image.FromStream(new System.IO.MemoryStream(b)); } catch (ArgumentException) { e.Value = null; } e.FormattingApplied = true; }
