@@ -2734,8 +2734,8 @@ BEGIN
     END
 END
 GO
--- The file-name mapping of a profile (PROFILEPROPMAPPING): the rows listed (an empty MAPID makes a new row) and the
--- removal of those in MAPIDREMOVE, lists ended by ♠.
+-- The file-name mapping of a profile (PROFILEPROPMAPPING): the rows listed (an empty MAPID or the dialog's -1 makes a
+-- new row with the next id) and the removal of those in MAPIDREMOVE, lists ended by ♠.
 CREATE PROCEDURE ADDUPDATEPROFILEPROPMAP @PROFILEID VARCHAR(6), @MAPPEDTO NVARCHAR(MAX) = NULL, @FORMAT NVARCHAR(MAX) = NULL,
     @FORMATNAME NVARCHAR(MAX) = NULL, @MAPID NVARCHAR(MAX) = NULL, @LOCKED NVARCHAR(MAX) = NULL, @MAPIDREMOVE NVARCHAR(MAX) = NULL
 AS
@@ -2755,11 +2755,9 @@ BEGIN
         SET @P3 = CHARINDEX(N'♠', @FORMATNAME)
         SET @P4 = CHARINDEX(N'♠', @MAPID)
         SET @P5 = CHARINDEX(N'♠', @LOCKED)
-        IF @P4 > 1
-        BEGIN
-            SET @ID = CONVERT(INT, SUBSTRING(@MAPID, 1, @P4 - 1))
-            DELETE FROM PROFILEPROPMAPPING WHERE MAPID = @ID
-        END
+        SET @ID = CASE WHEN @P4 > 1 THEN CONVERT(INT, SUBSTRING(@MAPID, 1, @P4 - 1)) ELSE 0 END
+        IF @ID > 0
+            DELETE FROM PROFILEPROPMAPPING WHERE PROFILEID = @PROFILEID AND MAPID = @ID
         ELSE
             SELECT @ID = ISNULL(MAX(MAPID), 0) + 1 FROM PROFILEPROPMAPPING
         IF @P1 > 1   -- an empty entry (a profile without mappings sends '♠') maps nothing
@@ -2813,7 +2811,8 @@ BEGIN
     EXEC PROFILE_SETEXTERNAL @PFID, @EXPROID, @EXDEPENDENTON, @EXQUERY, @EXLOOKUP, @DSNNAME, @INDEXRELATION, @COLNAME
 END
 GO
--- Adds one value of a fixed-choice index each time an entry ends in the ♠-separated list.
+-- Adds each value of a fixed-choice index that the ♠-separated list names and the index does not hold yet (a value
+-- renamed in the dialog is already stored).
 CREATE PROCEDURE PROPERTY_ADDVALUES @PID VARCHAR(6), @PRVAL NVARCHAR(MAX)
 AS
 BEGIN
@@ -2824,6 +2823,7 @@ BEGIN
     BEGIN
         SET @P1 = CHARINDEX(N'♠', @PRVAL)
         SELECT @N = ISNULL(MAX(PID), 0) + 1 FROM PROPERTYVALUE
+        IF NOT EXISTS (SELECT 1 FROM PROPERTYVALUE WHERE PROPERTYID = @PID AND PROPERTYVALUE = SUBSTRING(@PRVAL, 1, @P1 - 1))
         INSERT INTO PROPERTYVALUE (PROPERTYID, PROPERTYVALUE, PID) VALUES (@PID, SUBSTRING(@PRVAL, 1, @P1 - 1), @N)
         SET @PRVAL = SUBSTRING(@PRVAL, @P1 + 1, LEN(@PRVAL))
     END

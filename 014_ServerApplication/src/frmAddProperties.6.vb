@@ -350,7 +350,7 @@ Partial Public Class frmAddProperties
                 lblCurrency.Visible = False
                 txtcurrencysymb.Visible = False
                 lblDecimals.Location = New System.Drawing.Point(227, 35)
-                spnDecimal.Location = New System.Drawing.Point(274, 31)
+                spnDecimal.Location = New System.Drawing.Point(282, 31)
                 If maskid = "" OrElse Not strmasktype_org = "FIXEDDIGIT" OrElse Not strmasktype_org = "CURRENCY" Then
                     spnFixedDigit.Value = 1
                 End If
@@ -364,7 +364,7 @@ Partial Public Class frmAddProperties
                 lblCurrency.Visible = True
                 txtcurrencysymb.Visible = True
                 lblDecimals.Location = New System.Drawing.Point(227, 35)
-                spnDecimal.Location = New System.Drawing.Point(274, 31)
+                spnDecimal.Location = New System.Drawing.Point(282, 31)
                 If maskid = "" OrElse Not strmasktype_org = "CURRENCY" OrElse Not strmasktype_org = "FIXEDDIGIT" Then
                     txtcurrencysymb.Text = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.CurrencySymbol
                     spnDecimal.Value = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalDigits
@@ -375,10 +375,10 @@ Partial Public Class frmAddProperties
                 lblFixedDigit.Visible = False
                 lblDecimals.Visible = True
                 ' Percent hides the fixed-digit pair, so the decimals label and spinner move left
-                ' from 227/274 to 96/143 to fill the gap. The fixed and currency branches move
+                ' from 227/282 to 96/151 to fill the gap. The fixed and currency branches move
                 ' them back.
                 lblDecimals.Location = New System.Drawing.Point(96, 35)
-                spnDecimal.Location = New System.Drawing.Point(143, 31)
+                spnDecimal.Location = New System.Drawing.Point(151, 31)
                 spnFixedDigit.Visible = False
                 spnDecimal.Visible = True
                 lblCurrency.Visible = False
