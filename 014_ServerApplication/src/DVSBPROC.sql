@@ -249,12 +249,13 @@ END
 GO
 -- ==== 001 JalraVex: favourites (MYWORKSPACEDOCS rows with EVENTCODE 1) ====
 
--- INTID: 0 all, 1 files, 2 folders, 3 files and folders (no saved searches).
+-- INTID: 0 all, 1 files, 2 folders, 3 files and folders (no saved searches). ICONID: the folder's icon (a file's folder's).
 CREATE PROCEDURE GETFAVORITES @INTID SMALLINT, @USERID CHAR(6)
 AS
 BEGIN
     SET NOCOUNT ON;
-    SELECT FFID, FFNAME, ORDERNO, EVENTDATE FROM MYWORKSPACEDOCS
+    SELECT FFID, FFNAME, ORDERNO, EVENTDATE, F.ICONID FROM MYWORKSPACEDOCS
+        LEFT JOIN CONTAINER C ON C.FILEID = FFID LEFT JOIN FOLDERSTRUCTURE F ON F.FOLDERID = ISNULL(C.FOLDERID, FFID)
     WHERE USERID = @USERID AND EVENTCODE = 1
         AND (@INTID = 0 OR (@INTID = 1 AND SUBSTRING(FFID, 1, 2) = 'FL') OR (@INTID = 2 AND SUBSTRING(FFID, 1, 2) = 'FD')
             OR (@INTID = 3 AND SUBSTRING(FFID, 1, 2) IN ('FL', 'FD')))
@@ -2470,8 +2471,8 @@ BEGIN
                 SET @NEXT = 'FD' + RIGHT('00000000' + CONVERT(VARCHAR(8), @NUM), 8)
                 SELECT @SEID = SECURITYID, @ATID = AUDITID FROM FOLDERSTRUCTURE WHERE FOLDERID = @CUR
                 INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERACCESSEDDATE,
-                    FOLDERMODIFIEDDATE, SECURITYID, AUDITID, OWNERID, PROFID)
-                VALUES (@NEXT, @SEG, @CUR, GETDATE(), GETDATE(), GETDATE(), @SEID, @ATID, @UID, @PROFID)
+                    FOLDERMODIFIEDDATE, SECURITYID, AUDITID, OWNERID, PROFID, ICONID)
+                VALUES (@NEXT, @SEG, @CUR, GETDATE(), GETDATE(), GETDATE(), @SEID, @ATID, @UID, @PROFID, 1)
                 UPDATE FOLDERSTRUCTURE SET HASCHILD = 1 WHERE FOLDERID = @CUR
                 SET @NEW = 1
             END
@@ -2734,8 +2735,8 @@ BEGIN
     END
 END
 GO
--- The file-name mapping of a profile (PROFILEPROPMAPPING): the rows listed (an empty MAPID makes a new row) and the
--- removal of those in MAPIDREMOVE, lists ended by ♠.
+-- The file-name mapping of a profile (PROFILEPROPMAPPING): the rows listed (an empty MAPID or the dialog's -1 makes a
+-- new row with the next id) and the removal of those in MAPIDREMOVE, lists ended by ♠.
 CREATE PROCEDURE ADDUPDATEPROFILEPROPMAP @PROFILEID VARCHAR(6), @MAPPEDTO NVARCHAR(MAX) = NULL, @FORMAT NVARCHAR(MAX) = NULL,
     @FORMATNAME NVARCHAR(MAX) = NULL, @MAPID NVARCHAR(MAX) = NULL, @LOCKED NVARCHAR(MAX) = NULL, @MAPIDREMOVE NVARCHAR(MAX) = NULL
 AS
@@ -2755,11 +2756,9 @@ BEGIN
         SET @P3 = CHARINDEX(N'♠', @FORMATNAME)
         SET @P4 = CHARINDEX(N'♠', @MAPID)
         SET @P5 = CHARINDEX(N'♠', @LOCKED)
-        IF @P4 > 1
-        BEGIN
-            SET @ID = CONVERT(INT, SUBSTRING(@MAPID, 1, @P4 - 1))
-            DELETE FROM PROFILEPROPMAPPING WHERE MAPID = @ID
-        END
+        SET @ID = CASE WHEN @P4 > 1 THEN CONVERT(INT, SUBSTRING(@MAPID, 1, @P4 - 1)) ELSE 0 END
+        IF @ID > 0
+            DELETE FROM PROFILEPROPMAPPING WHERE PROFILEID = @PROFILEID AND MAPID = @ID
         ELSE
             SELECT @ID = ISNULL(MAX(MAPID), 0) + 1 FROM PROFILEPROPMAPPING
         IF @P1 > 1   -- an empty entry (a profile without mappings sends '♠') maps nothing
@@ -2813,7 +2812,8 @@ BEGIN
     EXEC PROFILE_SETEXTERNAL @PFID, @EXPROID, @EXDEPENDENTON, @EXQUERY, @EXLOOKUP, @DSNNAME, @INDEXRELATION, @COLNAME
 END
 GO
--- Adds one value of a fixed-choice index each time an entry ends in the ♠-separated list.
+-- Adds each value of a fixed-choice index that the ♠-separated list names and the index does not hold yet (a value
+-- renamed in the dialog is already stored).
 CREATE PROCEDURE PROPERTY_ADDVALUES @PID VARCHAR(6), @PRVAL NVARCHAR(MAX)
 AS
 BEGIN
@@ -2824,6 +2824,7 @@ BEGIN
     BEGIN
         SET @P1 = CHARINDEX(N'♠', @PRVAL)
         SELECT @N = ISNULL(MAX(PID), 0) + 1 FROM PROPERTYVALUE
+        IF NOT EXISTS (SELECT 1 FROM PROPERTYVALUE WHERE PROPERTYID = @PID AND PROPERTYVALUE = SUBSTRING(@PRVAL, 1, @P1 - 1))
         INSERT INTO PROPERTYVALUE (PROPERTYID, PROPERTYVALUE, PID) VALUES (@PID, SUBSTRING(@PRVAL, 1, @P1 - 1), @N)
         SET @PRVAL = SUBSTRING(@PRVAL, @P1 + 1, LEN(@PRVAL))
     END
