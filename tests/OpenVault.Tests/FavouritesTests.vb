@@ -49,4 +49,19 @@ Public Class FavouritesTests
             SqlServerFixture.Scalar("DELETE FROM FOLDERSTRUCTURE WHERE FOLDERID = @p0", folder)
         End Try
     End Sub
+
+    ' Bob's favourite folder Invoices clicked on the bar (the dialog opened at the root) opens: its documents are listed
+    ' and the path names it.
+    <Fact>
+    Public Sub AFavouriteFolderOpensWhenClicked()
+        Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Melranex\DVSB").SetValue("OpenVault", "MelraNex")
+        Dim f As New frmOpenvault("UR0002", "ONLYFILES", "", False, "*.*", "DV", False, frmOpenvault.OpenVaultCallFrom.Client)
+        f.Show()
+        Application.DoEvents()
+        Dim bar As Bar = CType(GetType(frmOpenvault).GetField("_BarFav", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), Bar)
+        bar.ItemLinks.Cast(Of BarItemLink).First(Function(l) l.Item.Caption = "Invoices").Item.PerformClick()
+        Assert.Equal("Repository\Cabinet\Invoices", f.Controls.Find("txtPath", True)(0).Text)
+        Assert.Contains("march.pdf", CType(f.Controls.Find("lvdrfl", True)(0), ListView).Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+        f.Dispose()
+    End Sub
 End Class

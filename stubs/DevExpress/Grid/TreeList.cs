@@ -127,7 +127,7 @@ namespace DevExpress.XtraTreeList
         public TreeListNode FocusedNode
         {
             get => Wrap(SelectedNode);
-            set { SelectedNode = value?.TN; if (value == null) RaiseFocus(); }
+            set { if (value != null && Wrap(value.TN) != value) return; SelectedNode = value?.TN; if (value == null) RaiseFocus(); }
         }
         public void SetFocusedNode(TreeListNode node) => FocusedNode = node;
         internal TreeListNode Wrap(TreeNode tn) => tn != null && map.TryGetValue(tn, out var n) ? n : null;
@@ -406,9 +406,10 @@ namespace DevExpress.XtraTreeList.Nodes
             tree.FocusFirst();
         }
         public TreeListNode Add(object nodeData) => tree.AppendNode(nodeData, owner);
-        public void Remove(TreeListNode n) { if (!items.Remove(n)) return; tree.Unregister(n); for (var s = tree.SelectedNode; s != null; s = s.Parent) if (s == n.TN) { tree.SelectedNode = null; break; } n.TN.Remove(); }
+        // the focused node removed passes the focus to its next sibling, else the previous one, else its parent
+        public void Remove(TreeListNode n) { var i = items.IndexOf(n); if (!items.Remove(n)) return; tree.Unregister(n); for (var s = tree.SelectedNode; s != null; s = s.Parent) if (s == n.TN) { tree.SelectedNode = (i < items.Count ? items[i] : i > 0 ? items[i - 1] : owner)?.TN; break; } n.TN.Remove(); }
         public void RemoveAt(int i) => Remove(items[i]);
-        public void Clear() { foreach (var n in items.ToList()) Remove(n); TNs.Clear(); }
+        public void Clear() { for (var s = tree.SelectedNode; s != null; s = s.Parent) if (items.Any(n => n.TN == s)) { tree.SelectedNode = owner?.TN; break; } foreach (var n in items.ToList()) Remove(n); TNs.Clear(); }
         public int IndexOf(TreeListNode n) => items.IndexOf(n);
         public bool Contains(TreeListNode n) => items.Contains(n);
         internal void Move(TreeListNode n, int index)
