@@ -57,7 +57,7 @@ Public Class OwnerLookupTests
                                                    GetType(frmAddFileFolder).GetMethod("cmdPath_ButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).Invoke(f, {f.cmdPath, Nothing})
                                                End Using
                                                Boxes.Find(Of LookUpEdit)(f, "lkpProfile").EditValue = "PR0001"
-                                               ' the Owner cell clicked, its list opened, the entry below the blank row picked
+                                               ' the Owner cell clicked, its list opened, the entry below the blank row picked (the first user)
                                                Dim gv = f.PropProf.gvProfile
                                                gv.FocusedRowHandle = gv.LocateByValue("PROPERTYID", "PP0098")
                                                gv.FocusedColumn = gv.Columns("PROPERTYVALUE")
@@ -86,6 +86,6 @@ Public Class OwnerLookupTests
             End Using
         End Try
         Assert.Empty(errors)
-        Assert.Equal("GR0001", owner)
+        Assert.Equal("UR0001", owner)
     End Sub
 End Class
