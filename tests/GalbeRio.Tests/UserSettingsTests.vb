@@ -3,7 +3,7 @@ Public Class UserSettingsTests
     Public Sub RoundTrip()
         ModMain.show_error = False
         ' Mono takes ApplicationData (APPDATA on Windows), where WriteLog writes, from XDG_CONFIG_HOME.
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.GetTempPath())
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "dvsb-tests-appdata")).FullName)
         XMLFlags.ReadUserXMLSettings("<Settings><skin>Dark</skin><checkoutfileopen>FALSE</checkoutfileopen>" &
             "<sort_wfmanage>NAME</sort_wfmanage><checkoutpath>NULL</checkoutpath><taskusers></taskusers></Settings>")
         Dim mmfVar As MMFVariables = SharedMMF.ReadObjectFromMMF(SharedMMF.MapMode.Client)

@@ -30,8 +30,9 @@ Partial Public NotInheritable Class SqlServerFixture
     Private ReadOnly saved As New List(Of Tuple(Of RegistryKey, String, String, Object))
 
     Public Sub New()
-        ' Mono takes ApplicationData, where WriteLog writes, from XDG_CONFIG_HOME; errors are logged, not shown.
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.GetTempPath())
+        ' Mono takes ApplicationData, where WriteLog writes, from XDG_CONFIG_HOME; errors are logged, not shown. It is not
+        ' the temp folder itself: under MONO_IOMAP its MELRANEX folder would take the place of the previewer's Temp\Melranex.
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "dvsb-tests-appdata")).FullName)
         Dim modMain As Type = Type.GetType("GalbeRio.ModMain, GalbeRio")
         If modMain IsNot Nothing Then modMain.GetField("show_error").SetValue(Nothing, False)
         Dim l As New TcpListener(IPAddress.Loopback, 0)

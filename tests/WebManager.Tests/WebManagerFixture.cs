@@ -36,7 +36,7 @@ namespace WebManager.Tests
             string tmp = Path.Combine(Path.GetTempPath(), "webmanager-tests-" + Guid.NewGuid().ToString("N"));
             Site = tmp + "-site"; data = tmp + "-db"; State = tmp + "-iis";
             Environment.SetEnvironmentVariable("WEBADMIN_STATE", State);
-            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.GetTempPath());
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "dvsb-tests-appdata")).FullName);
             GalbeRio.ModMain.show_error = false;
             sqlPort = FreePort();
             do SitePort = FreePort(); while (SitePort + 1000 > 65535);
