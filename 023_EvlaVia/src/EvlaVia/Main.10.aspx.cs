@@ -720,6 +720,7 @@ namespace EvlaVia
                     // is zero-based.
                     GrdWrkFlowMaster.PageIndex = index / GrdWrkFlowMaster.SettingsPager.PageSize;
                     GrdWrkFlowMaster.ScrollToVisibleIndexOnClient = index;
+                    WorkflowGridMenu(GrdWrkFlowMaster.GetRowValues(index, "STEPID").ToString(), TreeMain.FocusedNode.Key.ToString());   // the row's context menu (its right-click)
                 }
                 UPMainTabs.Update();
             }

@@ -429,7 +429,7 @@ namespace EvlaVia
                 // setting take ownership button
                 foreach (DevExpress.Web.MenuItem mItem in ContextMenuWFGrid.Items)
                 {
-                    if (mItem.Name == "TAKEOWNERSHIP")
+                    if (mItem.Name == "TAKEOWNERSHIP" || mItem.Name == "SURRENDEROWNERSHIP")   // the menu keeps the name set for the row before
                     {
                         OM_Menu = mItem;
                         break;

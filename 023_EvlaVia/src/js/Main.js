@@ -51,18 +51,28 @@ function TreeMain_FocusedNodeChanged() {
 // the workflow grid's context menu acts on its focused row (the instance; a row clicked is focused by the grid's
 // post-back): the pages open in WFProcessWindow; a cancel (with its reason) goes by callbackMain, ownership and the
 // priority toggle by Main's page methods, and the grid is filled again (its "REFRESHGRID" callback)
-function ContextMenuWFGrid_ItemClick(name) {
+function ContextMenuWFGrid_ItemClick(name, parent) {
   mnuHideMenus();
   var row = document.querySelector('#GrdWrkFlowMaster tr.dxgvFocusedRow, #GrdWrkFlowMaster tr.dxFocused'), id = row ? row.getAttribute('data-key') : null;
   if (!id) return;
   var tree = (field('TreeMain_FK').value || '').split('|')[0], url = null;
-  if (name == 'Next Action') url = 'WFProcess.aspx?WFID=' + id + '&TREETAG=' + tree;
+  if (name == 'Next Action' || parent && parent.name == 'Next Action') url = 'WFProcess.aspx?WFID=' + id + '&TREETAG=' + tree + (parent ? '&TRANSID=' + encodeURIComponent(name) : '');
   else if (name == 'DELEGATE') url = 'WFDelegateTask.aspx?WFINSID=' + id;
   else if (name == 'WFDocsList') url = 'WFDocsList.aspx?INSTANCEID=' + id + '&FILEID=&FILENAME=';
   else if (name == 'Workflow History') url = 'WF_WorkFlowHistory.aspx?INSTANCEID=' + id + '&FILEID=&FILENAME=';
   if (url) { WFProcessWindow.SetContentUrl(url); WFProcessWindow.Show(); }
   else if (name == 'Cancel Workflow') { var why = prompt('Reason for cancelling the workflow:'); if (why != null) callbackMain.PerformCallback('CANCELFROMWFGRID##' + id + '##' + why); }
   else if (name == 'TAKEOWNERSHIP' || name == 'Priority') mnuPage(name == 'Priority' ? 'SetWFPriority' : 'TakeOwnership', { InstanceID: id }).then(function () { GrdWrkFlowMaster.PerformCallback('REFRESHGRID'); });
+  else if (name == 'SURRENDEROWNERSHIP') mnuPage('SurrenderOwnership', { InstanceID: id }).then(function () { GrdWrkFlowMaster.PerformCallback('REFRESHGRID'); });
 }
 // a workflow cancelled from the grid: the grid without it
 window.addEventListener('load', function () { if (window.callbackMain_result == 'CANCELFROMWFGRID') GrdWrkFlowMaster.PerformCallback('REFRESHGRID'); });
+// the row's menu is made by the server for the row right-clicked (the grid's callback with its instance focuses it, and
+// Main's WorkflowGridMenu gives Next action the step's actions and offers Take or Surrender ownership), then shown again
+// at the same place once the page is back
+function mnuWFGridMenu(key, x, y) { sessionStorage.setItem('wfGridMenuAt', JSON.stringify({ key: key, x: x, y: y })); GrdWrkFlowMaster.PerformCallback(key); }
+window.addEventListener('load', function () {
+  var at = JSON.parse(sessionStorage.getItem('wfGridMenuAt') || 'null'), row = at && document.querySelector('#GrdWrkFlowMaster tr[data-key="' + at.key + '"]');
+  sessionStorage.removeItem('wfGridMenuAt'); sessionStorage.setItem('wfGridMenuFor', row ? at.key : '');
+  if (row) row.querySelector('td').dispatchEvent(new MouseEvent('contextmenu', { bubbles: true, clientX: at.x, clientY: at.y }));
+});

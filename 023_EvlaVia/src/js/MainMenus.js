@@ -136,6 +136,7 @@ document.addEventListener('contextmenu', function (x) {
     document.querySelectorAll('#TreeMain li.dxtlFocusedNode').forEach(function (f) { f.classList.remove('dxtlFocusedNode'); }); node.classList.add('dxtlFocusedNode');
   }
   if (row && sessionStorage.getItem('wfMenuFor') != mnuRowID()) { mnuWorkflowMenu(mnuRowID(), GrdMain.rows().indexOf(row), x.clientX, x.clientY); return; }
+  if (wf && sessionStorage.getItem('wfGridMenuFor') != wf.getAttribute('data-key')) { mnuWFGridMenu(wf.getAttribute('data-key'), x.clientX, x.clientY); return; }
   m.style.cssText = 'display:block;position:fixed;background:#fff;border:1px solid #888;z-index:900;left:0;top:0';
   m.style.left = Math.max(0, Math.min(x.clientX, window.innerWidth - m.offsetWidth)) + 'px';
   m.style.top = Math.max(0, Math.min(x.clientY, window.innerHeight - m.offsetHeight)) + 'px';
