@@ -6,7 +6,7 @@ using Xunit;
 namespace EvlaVia.Tests
 {
     /// <summary>Main's workflow grid menu made for the row right-clicked (Main's WorkflowGridMenu: take, then surrender
-    /// ownership).</summary>
+    /// ownership), the link and workflow grids hidden in the explorer after a reload.</summary>
     [Collection("site")]
     public class PagesMainGridsTests : SitePage
     {
@@ -39,6 +39,16 @@ namespace EvlaVia.Tests
             Assert.Matches("data-item-name=\"SURRENDEROWNERSHIP\"><a href=\"[^\"]+\">Surrender", surrender);
             Assert.Contains("data-item-name=\"Cancel Workflow\"", menu(surrender));   // the menu made again keeps its items
             Assert.Contains("mnuPage('SurrenderOwnership', { InstanceID: id })", Get("js/Main.js"));
+        }
+
+        [Fact]
+        public void AFolderListedAfterALinksListAndAReloadShowsNoOtherGrid()
+        {
+            Post("Main.aspx", Get("Main.aspx"), "__EVENTARGUMENT", "FillGrid##", "TreeMain", "MWSL-SL|MWSL|MW");
+            string listed = Post("Main.aspx", Get("Main.aspx"), "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##", "TreeMain", "FD00000001|0");
+            Assert.Matches("<td[^>]*>offer.txt</td>", listed);
+            Assert.Matches("<div id=\"GrdShare\" style=\"display:none;\">", listed);
+            Assert.Matches("<div id=\"GrdWrkFlowMaster\" style=\"[^\"]*display:none;", listed);
         }
     }
 }
