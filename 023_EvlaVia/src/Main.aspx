@@ -50,7 +50,8 @@
   <dxtl:ASPxTreeList ID="SearchTree" runat="server" KeyFieldName="SSNO" ParentFieldName="PARENTID" ClientSideEvents-FocusedNodeChanged="function(s, e) { var k = s.closest('li').getAttribute('data-key').split('#'); if (k[0] != 'SS-999') mnuPage('RefineOrExecute', { SID: k[0] }).then(function (r) { if (r == 'R') mnuOpen(['Search', 'AdvancedSearch', 'ProfileSearch'][k[1]] + '.aspx?SID=' + k[0], 'Search'); else mnuPage('ExecuteSearch', { SID: k[0] }).then(UpdateMain); }); }"><Columns><dxtl:TreeListDataColumn FieldName="SSNAME" /></Columns></dxtl:ASPxTreeList>
   <asp:UpdatePanel ID="UPBtnSearch" runat="server" UpdateMode="Conditional" OnUnload="UPBtnSearch_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxButton ID="btnSaveSearchMain" runat="server" Text="Save search" AutoPostBack="false" ClientSideEvents-Click="function(s, e) { ShowSaveSearch(); }" />
-  <dx:ASPxButton ID="btnRefineSearchMain" runat="server" Text="Refine search" />
+  <%-- Refine search opens Advanced search with the criteria of the search shown (the session's DSSAVESEARCH, SID=R) --%>
+  <dx:ASPxButton ID="btnRefineSearchMain" runat="server" Text="Refine search" AutoPostBack="false" ClientSideEvents-Click="function(s, e) { mnuOpen('AdvancedSearch.aspx?SID=R', 'Advanced search'); }" />
   <asp:UpdatePanel ID="UpTopFreeSearch" runat="server" UpdateMode="Conditional" OnUnload="UpTopFreeSearch_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <asp:Panel ID="explorerToolbar" runat="server"></asp:Panel>
   <dx:ASPxButton ID="btnHome" runat="server" Text="Home" />

@@ -6,7 +6,7 @@ using Xunit;
 namespace EvlaVia.Tests
 {
     /// <summary>Main's workflow grid menu made for the row right-clicked (Main's WorkflowGridMenu: take, then surrender
-    /// ownership), the link and workflow grids hidden in the explorer after a reload.</summary>
+    /// ownership), the link and workflow grids hidden in the explorer after a reload, and Refine search.</summary>
     [Collection("site")]
     public class PagesMainGridsTests : SitePage
     {
@@ -49,6 +49,15 @@ namespace EvlaVia.Tests
             Assert.Matches("<td[^>]*>offer.txt</td>", listed);
             Assert.Matches("<div id=\"GrdShare\" style=\"display:none;\">", listed);
             Assert.Matches("<div id=\"GrdWrkFlowMaster\" style=\"[^\"]*display:none;", listed);
+        }
+
+        [Fact]
+        public void RefineSearchOpensAdvancedSearchWithTheSearchShown()
+        {
+            string main = Get("Main.aspx");
+            Assert.Contains("{\"id\":\"btnRefineSearchMain\",\"uid\":\"btnRefineSearchMain\",\"name\":\"\",\"kind\":\"ASPxButton\",\"events\":{\"Click\":\"function(s, e) { mnuOpen(\\u0027AdvancedSearch.aspx?SID=R\\u0027, \\u0027Advanced search\\u0027); }\"}", main);
+            Post("Main.aspx", main, "__EVENTARGUMENT", "LoadSearchbtnSearchMain_new1", "btnSearchMain_new1", "offer");
+            Assert.Matches("value=\"offer\" name=\"txtAdvSearch\"", Get("AdvancedSearch.aspx?SID=R"));
         }
     }
 }
