@@ -125,6 +125,9 @@ GO
 INSERT INTO USER_SETTINGS (USERID, TAGCODE, DEFAULTVALUE, CURRENTVALUE) VALUES
 ('UR0000', 'OpenVaultWindowSize', '0,0,0,0,0', NULL), ('UR0000', 'ModifiedFolderSearch', '', NULL), ('UR0000', 'ModifiedFilenameWithPath', '', NULL)
 GO
+-- 009 (the import dialog's Add): the folder its file dialog opens at, none yet (the dialog then opens at the Desktop)
+INSERT INTO USER_SETTINGS (USERID, TAGCODE, DEFAULTVALUE, CURRENTVALUE) VALUES ('UR0000', 'DEFAULTLOCATION', '', NULL)
+GO
 -- 010/012/043 (ThisAddIn's start reads both; a missing row reads as -1, i.e. on): the Office saving options as the
 -- Server Manager shows a new repository's (frmServer: local save allowed, save override off).
 INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('MSOFFICERMVLOCALSAVE', 'FALSE'), ('MSOFFICESAVEOVERRIDE', 'FALSE')

@@ -140,6 +140,30 @@ Public Class DVImportTests
         Assert.Empty(Files("FD00000001"))
     End Sub
 
+    ' The import dialog's Add opens the file dialog (at the folder it last used; none yet, the Desktop).
+    <Fact>
+    Public Sub AddOpensTheFileDialog()
+        Dim a As String = NewFile("notes.txt", "notes")
+        ' the defaults user's setting as a new database holds it (DEFAULTEFORMS.sql), read at the session's start
+        SqlServerFixture.Scalar(Text.RegularExpressions.Regex.Split(File.ReadAllText(Path.Combine(SqlServerFixture.ScriptDir, "DEFAULTEFORMS.sql")), "^\s*GO\s*$", Text.RegularExpressions.RegexOptions.Multiline).First(Function(b) b.Contains("'DEFAULTLOCATION'")))
+        Start()
+        Dim dialogs As New List(Of String)
+        Dim texts As List(Of String) = Nothing
+        Using bx As New Boxes(Sub(d)
+                                  dialogs.Add(d.GetType().FullName)
+                                  d.Close()
+                              End Sub)
+            bx.On(Of frmAddFileFolder)(Sub(f)
+                                           f.btnAdd.PerformClick()
+                                           f.cmdCancel.PerformClick()
+                                       End Sub)
+            Call New clsIPC().MessageParse("SENDTODVSB?" & a)
+            texts = bx.Texts
+        End Using
+        Assert.Contains("OpenDialog.frmImport", dialogs)
+        Assert.DoesNotContain(texts, Function(t) t.Contains("Exception"))
+    End Sub
+
     ' A title with a character that no file name may hold is refused.
     <Fact>
     Public Sub AnInvalidFileNameIsRefused()

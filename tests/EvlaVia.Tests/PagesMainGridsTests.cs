@@ -52,6 +52,17 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void AFolderChosenAfterALinksListShowsTheExplorersGridAgain()
+        {
+            // the tree posts FillGrid## for a node chosen while the explorer's grid is hidden (a links list shown)
+            Assert.Contains("(grid && grid.offsetParent === null) ? 'FillGrid##'", Get("js/Main.js"));
+            string links = Post("Main.aspx", Get("Main.aspx"), "__EVENTARGUMENT", "FillGrid##", "TreeMain", "MWSL-SL|MWSL|MW");
+            string listed = Post("Main.aspx", links, "__EVENTARGUMENT", "FillGrid##", "TreeMain", "FD00000001|0");
+            Assert.Matches("<td[^>]*>offer.txt</td>", listed);
+            Assert.Matches("<div id=\"GrdShare\" style=\"display:none;\">", listed);
+        }
+
+        [Fact]
         public void RefineSearchOpensAdvancedSearchWithTheSearchShown()
         {
             string main = Get("Main.aspx");

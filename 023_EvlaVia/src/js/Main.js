@@ -43,10 +43,11 @@ function ShowNotesPanel() {
   if (id) window.open('DocNotes-RightPnl.aspx?FID=' + encodeURIComponent(id), 'DocNotes', 'width=420,height=520');
 }
 // the tree's focused node: its key is the first of the path the tree posts (TreeMain_FK); the workflow lists
-// (WFLOW...) and the link lists (MWSL-SL/RL/SR) are filled by "FillGrid##", the other nodes by the explorer's refresh
+// (WFLOW...), the link lists (MWSL-SL/RL/SR) and a node chosen after them (which shows the explorer's grid again) are
+// filled by "FillGrid##", the other nodes by the explorer's refresh
 function TreeMain_FocusedNodeChanged() {
-  var key = (field('TreeMain_FK').value || '').split('|')[0];
-  __doPostBack('', /^(WF|MWSL-)/.test(key) ? 'FillGrid##' : 'FillGrid_EXPLORERMODE##');
+  var key = (field('TreeMain_FK').value || '').split('|')[0], grid = document.getElementById('GrdMain');
+  __doPostBack('', /^(WF|MWSL-)/.test(key) || (grid && grid.offsetParent === null) ? 'FillGrid##' : 'FillGrid_EXPLORERMODE##');
 }
 // the workflow grid's context menu acts on its focused row (the instance; a row clicked is focused by the grid's
 // post-back): the pages open in WFProcessWindow; a cancel (with its reason) goes by callbackMain, ownership and the
