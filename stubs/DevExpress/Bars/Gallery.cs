@@ -58,8 +58,10 @@ namespace DevExpress.XtraBars.Ribbon
 
     public class GalleryItemGroup
     {
+        string caption = "";
         public GalleryItemGroup() { Items = new GalleryItemCollection(this); }
-        public string Caption { get; set; } = "";
+        // a new caption (a renamed document) is drawn at once
+        public string Caption { get => caption; set { if (caption == value) return; caption = value; Gallery?.Repaint(); } }
         public GalleryItemGroupCaptionAlignment CaptionAlignment { get; set; }
         public object Tag { get; set; }
         public bool Visible { get; set; } = true;
