@@ -329,7 +329,7 @@ namespace DevExpress.XtraEditors
         }
     }
 
-    public abstract class PopupBaseEdit : ButtonEdit, DevExpress.Utils.Win.IPopupControl
+    public abstract class PopupBaseEdit : ButtonEdit, DevExpress.Utils.Win.IPopupControl, IMessageFilter
     {
         Popup.PopupBaseForm form;
         protected PopupBaseEdit()
@@ -368,14 +368,23 @@ namespace DevExpress.XtraEditors
             // the keyboard focus stays in the editor's box while its list is open: typed text goes there, the list's keys on to it
             FocusInner();
             Application.Idle += CloseWhenHidden;
+            Application.AddMessageFilter(this);
             Properties.RaisePopup(this);
         }
         // the drop-down goes when its editor is hidden (another tab, a closed window)
         void CloseWhenHidden(object sender, EventArgs e) { if (!Visible || IsDisposed) ClosePopup(AcceptOnOutsideClick ? PopupCloseMode.Normal : PopupCloseMode.Cancel); }
+        // and when a mouse button goes down outside the editor and its drop-down (the real control watches the mouse)
+        bool IMessageFilter.PreFilterMessage(ref Message m)
+        {
+            if ((m.Msg == 0x201 || m.Msg == 0x204 || m.Msg == 0x207) && IsPopupOpen && !(FromChildHandle(m.HWnd) is Control c && (c == this || Contains(c) || c == form || form.Contains(c))))
+                ClosePopup(AcceptOnOutsideClick ? PopupCloseMode.Normal : PopupCloseMode.Cancel);
+            return false;
+        }
         public void ClosePopup() => ClosePopup(PopupCloseMode.Normal);
         protected internal void ClosePopup(PopupCloseMode mode)
         {
             Application.Idle -= CloseWhenHidden;
+            Application.RemoveMessageFilter(this);
             if (!IsPopupOpen) return;
             var accept = mode != PopupCloseMode.Cancel;
             var e = new CloseUpEventArgs(accept ? PopupResult() : EditValue, accept, mode);
@@ -876,6 +885,8 @@ namespace DevExpress.XtraEditors
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemCheckedComboBoxEdit();
         public new RepositoryItemCheckedComboBoxEdit Properties => (RepositoryItemCheckedComboBoxEdit)base.Properties;
         protected internal override bool AcceptOnOutsideClick => true;
+        // the box shows the checked items' texts, also while it has the focus
+        protected override bool ShowRawWhileFocused => false;
         protected override Popup.PopupBaseForm CreatePopupForm() => new Popup.CheckedPopupContainerForm(this);
         protected override Control CreatePopupContent()
         {
