@@ -108,9 +108,9 @@ namespace DevExpress.XtraGrid.Views.Base
         public virtual object DataSource => list;
         public bool IsEditing => editor != null || (Dgv?.IsCurrentCellInEditMode ?? false);
         public DevExpress.XtraEditors.BaseEdit ActiveEditor => editor;
-        DevExpress.XtraEditors.BaseEdit editor; int editRow; GridColumn editCol; bool closing;
+        DevExpress.XtraEditors.BaseEdit editor; int editRow; GridColumn editCol; bool closing; Point? click;
         internal virtual RepositoryItem EditorFor(int h, GridColumn c, bool forEditing) => c?.ColumnEdit;
-        void ShowInplace(int h, GridColumn col, RepositoryItem item)
+        void ShowInplace(int h, GridColumn col, RepositoryItem item, Point? at)
         {
             var d = Dgv; CloseInplace(true);
             var ed = item.CreateEditor(); editor = ed; editRow = h; editCol = col;
@@ -123,6 +123,9 @@ namespace DevExpress.XtraGrid.Views.Base
             };
             d.Controls.Add(ed); ed.Focus();
             ShownEditor?.Invoke(this, EventArgs.Empty);
+            // the click that opened the editor goes on to it, as DevExpress passes the mouse to the editor it opens: a click on
+            // the cell's drop-down button opens the list at once
+            if (at is Point p && ed is DevExpress.XtraEditors.ButtonEdit be) foreach (DevExpress.XtraEditors.Controls.EditorButton b in be.Properties.Buttons) if (be.ButtonBounds(b).Contains(p.X - ed.Left, p.Y - ed.Top)) { be.PerformClick(b); break; }
         }
         // A picture cell has no editing control of its own (the grid begins no edit there): a click goes to its picture editor's
         // Click, as DevExpress passes the mouse click on to the editor it opens (nothing to edit there, so none is shown).
@@ -346,9 +349,9 @@ namespace DevExpress.XtraGrid.Views.Base
                 if (col != null && !col.OptionsColumn.AllowEdit) { e.Cancel = true; return; }
                 var item = c.Cancel ? null : EditorFor(e.RowIndex, col, true);
                 if (item == null || item is RepositoryItemCheckEdit) return;
-                e.Cancel = true; int r = e.RowIndex; d.BeginInvoke(new Action(() => ShowInplace(r, col, item)));
+                e.Cancel = true; int r = e.RowIndex; var at = click; d.BeginInvoke(new Action(() => ShowInplace(r, col, item, at)));
             };
-            d.CellClick += (s, e) => { if (GridControl?.MainViewCore == this && e.RowIndex >= 0 && e.ColumnIndex >= 0 && !d.ReadOnly && !d.Columns[e.ColumnIndex].ReadOnly && !(d.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn)) { if (d.Columns[e.ColumnIndex] is DataGridViewImageColumn) ClickPicture(e.RowIndex, Columns.ForDgv(d.Columns[e.ColumnIndex])); else d.BeginEdit(true); } };
+            d.CellClick += (s, e) => { if (GridControl?.MainViewCore == this && e.RowIndex >= 0 && e.ColumnIndex >= 0 && !d.ReadOnly && !d.Columns[e.ColumnIndex].ReadOnly && !(d.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn)) { if (d.Columns[e.ColumnIndex] is DataGridViewImageColumn) ClickPicture(e.RowIndex, Columns.ForDgv(d.Columns[e.ColumnIndex])); else { click = d.PointToClient(Control.MousePosition); d.BeginEdit(true); click = null; } } };
             d.CurrentCellChanged += (s, e) => { if (editor != null) CloseInplace(true); };
             d.EditingControlShowing += (s, e) => { if (GridControl?.MainViewCore == this) ShownEditor?.Invoke(this, EventArgs.Empty); };
             d.Scroll += (s, e) => { if (editor != null) CloseInplace(true); };
