@@ -175,6 +175,34 @@ Public Class IndexCellEditorTests
         Assert.Contains("Globex", values)
     End Sub
 
+    ' A second index (Number), and a click into its cell (the mouse down on its value): the grid keeps the index names in
+    ' view (no sideways scroll).
+    <Fact>
+    Public Sub AClickedIndexCellKeepsTheIndexNamesInView()
+        Dim offset As Integer = -1
+        Using cn As New Data.SqlClient.SqlConnection(SqlServerFixture.ConnectionString)
+            cn.Open()
+            SqlServerFixture.Exec(cn, "INSERT INTO PROPERTIES (PROPERTYID,PROPERTYNAME,DATATYPE) VALUES ('PR0011','Number','Text')")
+            SqlServerFixture.Exec(cn, "INSERT INTO PROFILEPROPERTIES (PROFILEID,PROPERTYID,REQUIREDFIELD,SEQUENCE) VALUES ('PF0001','PR0011',0,2)")
+        End Using
+        Try
+            Filed(Sub(f)
+                      Dim d = C(Of Control)(C(Of Object)(f, "PropProfSim"), "gdProfile").Controls.OfType(Of DataGridView).First
+                      Dim cell = d.GetCellDisplayRectangle(d.Columns("colPROPERTYVALUE").Index, 1, False)
+                      GetType(Control).GetMethod("OnMouseDown", nf).Invoke(d, {New MouseEventArgs(MouseButtons.Left, 1, cell.X + 10, cell.Y + 5, 0)})
+                      Wait(3)
+                      offset = d.HorizontalScrollingOffset
+                  End Sub)
+        Finally
+            Using cn As New Data.SqlClient.SqlConnection(SqlServerFixture.ConnectionString)
+                cn.Open()
+                SqlServerFixture.Exec(cn, "DELETE FROM PROFILEPROPERTIES WHERE PROPERTYID='PR0011'")
+                SqlServerFixture.Exec(cn, "DELETE FROM PROPERTIES WHERE PROPERTYID='PR0011'")
+            End Using
+        End Try
+        Assert.Equal(0, offset)
+    End Sub
+
     ' A page turned in the thumbnail view: its thumbnail is drawn turned (wider than high) at once.
     <Fact>
     Public Sub APageTurnedInTheThumbnailViewIsRedrawnAtOnce()

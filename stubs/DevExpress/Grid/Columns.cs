@@ -61,7 +61,8 @@ namespace DevExpress.XtraGrid.Columns
         {
             if (DgvColumn == null || DgvColumn.DataGridView == null) { View?.ColumnsChanged(); return; }
             DgvColumn.Visible = visible && visibleIndex >= 0;
-            if (DgvColumn.Visible) DgvColumn.DisplayIndex = Math.Min(visibleIndex, DgvColumn.DataGridView.Columns.Count - 1);
+            // a hidden column goes after the shown ones: it takes no place before them (the grid scrolling a clicked cell into view counts the columns before it)
+            DgvColumn.DisplayIndex = DgvColumn.Visible ? Math.Min(visibleIndex, DgvColumn.DataGridView.Columns.Count - 1) : DgvColumn.DataGridView.Columns.Count - 1;
             DgvColumn.DataPropertyName = FieldName;
             // the columns shown share the grid's width again
             (View as Views.Grid.GridView)?.FitColumns();
