@@ -31,7 +31,7 @@ using (var c = new SqlConnection(cs.ConnectionString))
         RunScript(c, Read("DVSBDATABASE.sql").Replace(@"C:\DVSB Data\DB", docs + @"\DB").Replace(@"C:\DVSB Data", docs));
         RunScript(c, Regex.Replace(Read("DVSBTABLE.sql"), @"\bDVSB\b", db));
         RunScript(c, Regex.Replace(Read("DVSBFUN.sql"), @"\bDVSB\b", db));
-        RunScript(c, Regex.Replace(Regex.Replace(Read("DVSBPROC.sql"), @"\bDVSB\b", db), "<<SampleXXXDatabase>>", "General"));
+        RunScript(c, Regex.Replace(Regex.Replace(Read("DVSBPROC.sql"), @"\bDVSB\b", db), "<<SampleXXXDatabase>>", "None"));
         RunScript(c, Regex.Replace(Read("DEFAULTEFORMS.sql"), @"\bDVSB\b", db));
         RunScript(c, Read("CREATEMELRANEXLOGIN.sql").Replace("DVSBSA_8uSr@CLd8", pwd.Replace("'", "''")));
         // Setup's last step copies the stored (encrypted) Adminpwd into the administrator's row (setupStatus).

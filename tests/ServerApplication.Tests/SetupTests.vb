@@ -21,13 +21,12 @@ Public Class SetupTests
         Application.DoEvents()
     End Sub
 
-    ' An empty database picked on the instance: Finish fills it (tables, procedures, the icons of DefaultFiles, ADMIN
-    ' with the password typed), stores the settings and the status window says it worked.
-    <Fact>
-    Public Sub FinishOnAnExistingInstanceFillsTheEmptyDatabase()
-        SqlServerFixture.Scalar("CREATE DATABASE SETUPDB")
-        Dim saved As Object() = {M("connectionString"), M("objDB"), JalraVex.mainmodule.ConnectionString}
+    ' The wizard run on database db (created empty on the instance) with the Sample data choice sample: the status
+    ' window's label that shows at its end.
+    Private Function RunSetup(ByVal db As String, ByVal sample As String) As String
+        SqlServerFixture.Scalar("CREATE DATABASE " & db)
         Dim status As String = ""
+        Dim saved As Object() = {M("connectionString"), M("objDB"), JalraVex.mainmodule.ConnectionString}
         ' Setup reads DefaultFiles beside the program (Application.StartupPath), here the test host's folder: the copy
         ' the 014 build put beside this test is placed there for the run.
         Dim built As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DefaultFiles"), files As String = Path.Combine(Application.StartupPath, "DefaultFiles")
@@ -43,9 +42,10 @@ Public Class SetupTests
             Boxes.Find(Of TextEdit)(f, "txtpwd").Text = "x"
             Boxes.Find(Of TextEdit)(f, "txtDBUser").Text = "sa"
             Boxes.Find(Of HyperLinkEdit)(f, "hyVerifyPwd").ShowBrowser()
-            Boxes.Find(Of GridLookUpEdit)(f, "ledatabase").EditValue = "SETUPDB"
+            Boxes.Find(Of GridLookUpEdit)(f, "ledatabase").EditValue = db
             Boxes.Find(Of TextEdit)(f, "txtDOCSSApwd").Text = "Admin#2024x"
             Boxes.Find(Of TextEdit)(f, "txtReDOCSSApwd").Text = "Admin#2024x"
+            Boxes.Find(Of ComboBoxEdit)(f, "cmbSampleDB").Text = sample
             Using b As New Boxes
                 ' The status window is watched until its work ends (its thread shows each step on the window's own thread).
                 b.On(Of setupStatus)(Sub(s)
@@ -69,6 +69,14 @@ Public Class SetupTests
             M("objDB") = saved(1)
             JalraVex.mainmodule.ConnectionString = CStr(saved(2))
         End Try
+        Return status
+    End Function
+
+    ' An empty database picked on the instance: Finish fills it (tables, procedures, the icons of DefaultFiles, ADMIN
+    ' with the password typed), stores the settings and the status window says it worked.
+    <Fact>
+    Public Sub FinishOnAnExistingInstanceFillsTheEmptyDatabase()
+        Dim status As String = RunSetup("SETUPDB", "")
         Assert.Equal("lblSuccess", status)
         Dim key As RegistryKey = Registry.LocalMachine.OpenSubKey(ServerKey)
         Assert.Equal({"127.0.0.1\MELRANEX," & SqlServerFixture.Port, "SETUPDB", "False"}, {"SQLInstanceName", "DBName", "InstallDBbyUs"}.Select(Function(n) CStr(key.GetValue(n))))
@@ -78,6 +86,16 @@ Public Class SetupTests
             Assert.Equal(GalbeRio.ModMain.EncryptString("Admin#2024x", "1m22vvv5"), q("SELECT PASSWARD FROM USERMASTER WHERE USERID='UR0001'"))
             Assert.Equal(1, CInt(q("SELECT COUNT(*) FROM sys.procedures WHERE name='NEWFILE'")))
             Assert.Equal("F,D", String.Join(",", {1, 2}.Select(Function(i) CStr(q("SELECT ICONTYPE FROM ICONMASTER WHERE ICONID=" & i)))))
+        End Using
+    End Sub
+
+    ' Sample data General: its documents are filed into the sample folder, which exists, with the sample profile.
+    <Fact>
+    Public Sub GeneralSampleDataFilesItsDocumentsIntoTheSampleFolder()
+        Assert.Equal("lblSuccess", RunSetup("SAMPLEDB", "General"))
+        Using c As New SqlConnection(SqlServerFixture.ConnectionString.Replace("Initial Catalog=DVSB", "Initial Catalog=SAMPLEDB"))
+            c.Open()
+            Assert.Equal(6, CInt(New SqlCommand("SELECT COUNT(*) FROM CONTAINER C JOIN FOLDERSTRUCTURE F ON F.FOLDERID = C.FOLDERID JOIN PROFILE P ON P.PROFILEID = C.PROFID WHERE F.FOLDERNAME = 'Getting Started' AND P.PROFILENAME = 'General'", c).ExecuteScalar()))
         End Using
     End Sub
 End Class
