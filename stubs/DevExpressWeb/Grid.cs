@@ -253,9 +253,7 @@ namespace DevExpress.Web
         {
             rows.Clear();   // the old rows go first: the page's DataBinding handler may sort (SortBy) the new ones
             OnDataBinding(EventArgs.Empty);
-            IEnumerable src = DataSource as IEnumerable;
-            if (DataSource is DataTable dt) src = dt.DefaultView;
-            else if (DataSource is DataSet ds && ds.Tables.Count > 0) src = ds.Tables[0].DefaultView;
+            IEnumerable src = (IEnumerable)SourceView() ?? DataSource as IEnumerable;
             if (src is DataView view && !string.IsNullOrEmpty(FilterExpression))
             {
                 try { view = new DataView(view.Table, FilterExpression, view.Sort, view.RowStateFilter); src = view; } catch (Exception) { }
@@ -268,9 +266,12 @@ namespace DevExpress.Web
             DataBound?.Invoke(this, EventArgs.Empty);
         }
 
+        // the view a table source is read through: a DataView, a DataTable's, a DataSet's first table's
+        DataView SourceView() => DataSource as DataView ?? (DataSource as DataTable)?.DefaultView ?? ((DataSource as DataSet)?.Tables.Count > 0 ? ((DataSet)DataSource).Tables[0].DefaultView : null);
+
         void AutoColumns()
         {
-            var dv = DataSource as DataView ?? (DataSource as DataTable)?.DefaultView ?? ((DataSource as DataSet)?.Tables.Count > 0 ? ((DataSet)DataSource).Tables[0].DefaultView : null);
+            var dv = SourceView();
             if (Columns.Count == 0 && AutoGenerateColumns && dv != null)
                 foreach (DataColumn c in dv.Table.Columns) Columns.Add(c.DataType == typeof(DateTime) ? (GridViewColumn)new GridViewDataDateColumn(c.ColumnName) : new GridViewDataTextColumn(c.ColumnName));   // a date field gets a date column
         }
