@@ -127,8 +127,8 @@ CREATE TABLE PROPERTIES (
     LOCKED BIT NOT NULL DEFAULT 0,
     MASKID VARCHAR(10) NULL,
     UNIQUEVAL BIT NOT NULL DEFAULT 0,
-    -- 023 AddProperties: read with the index, written by nothing here
-    SETRELATION BIT NULL
+    -- 023 AddProperties: read with the index; written by NEWPROPERTY, UPDATEPROPERTY and their EXTERNAL_ forms
+    SETRELATION BIT NOT NULL DEFAULT 0
 )
 GO
 CREATE TABLE PROFILEPROPERTIES (

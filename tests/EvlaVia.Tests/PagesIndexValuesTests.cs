@@ -22,5 +22,16 @@ namespace EvlaVia.Tests
             Post(url, Get(url), "__EVENTARGUMENT", "PerformSave##1", "txtName", "May", "rdType", "0", "cmbProfile", "PF0611", "GrdProfileProps$ctl01$txtMask_PropVal", "1234.56");
             Assert.Equal("1234.56", Sql("SELECT PROPERTYVALUE FROM FOLDERPROPERTIES P INNER JOIN FOLDERSTRUCTURE F ON F.FOLDERID = P.FOLDERID WHERE F.FOLDERNAME = 'May' AND F.FOLDERHEADER = 'FD00000611'"));
         }
+
+        [Fact]
+        public void AnIndexIsEditedAndSavedWithItsRelation()
+        {
+            const string add = "AddProperties.aspx?ID=-1";
+            Post(add, Get(add), "__EVENTARGUMENT", "SAVEPROP", "txtIndexName", "Region61", "txtIndexDesc", "Region", "chkDocRelation", "chkDocRelation", "__Page$rdgKind", "rdgUserInput", "cmbDataType", "Text");
+            string edit = "AddProperties.aspx?ID=" + Sql("SELECT PROPERTYID FROM PROPERTIES WHERE PROPERTYNAME = 'Region61'");
+            Post(edit, Get(edit), "__EVENTARGUMENT", "SAVEPROP", "txtIndexName", "Region61", "txtIndexDesc", "Sales region", "chkDocRelation", "chkDocRelation", "__Page$rdgKind", "rdgUserInput", "cmbDataType", "Text");
+            Assert.Equal("Sales region", Sql("SELECT PROPERTYDESC FROM PROPERTIES WHERE PROPERTYNAME = 'Region61'"));
+            Assert.True((bool)Sql("SELECT SETRELATION FROM PROPERTIES WHERE PROPERTYNAME = 'Region61'"));
+        }
     }
 }
