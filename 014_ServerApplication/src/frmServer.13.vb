@@ -606,8 +606,8 @@ Partial Public Class frmServer
 #Region "Others, full-text search, help and proxy"
     ''' <summary>
     ''' A tab's settings as it is opened: the Proxy Setting tab hosts ucProxySettings (built once),
-    ''' the Others tab shows the stored options, User Connections the users logged in, Users the users, Services (once its
-    ''' grid is filled) the services' states.
+    ''' the Others tab shows the stored options, User Connections the users logged in, Users the users, Profiles/Indexes
+    ''' the profiles and indexes, Services (once its grid is filled) the services' states.
     ''' </summary>
     Private Sub tcServer_SelectedPageChanged(sender As Object, e As DevExpress.XtraTab.TabPageChangedEventArgs) Handles tcServer.SelectedPageChanged
         Try
@@ -619,6 +619,9 @@ Partial Public Class frmServer
                 FillConnectedClients()
             ElseIf e.Page Is tpUsers Then
                 FillUsers()
+            ElseIf e.Page Is tpProfile Then
+                FillProfile()
+                FillProperties()
             ElseIf e.Page Is tpService AndAlso gcServices.DataSource IsNot Nothing Then
                 service_status()
             End If

@@ -5,7 +5,7 @@ Imports Microsoft.Win32
 Imports Server_Application
 
 ' The Server Manager's restore of a scheduled backup, a report's XML export, a list index edited again, the field
-' menu of File name mapping and the Users tab, as the main window and its dialogs reach them.
+' menu of File name mapping, the Users tab and the Profiles/Indexes tab, as the main window and its dialogs reach them.
 <Collection("db")>
 Public Class RestoreExportIndexTests
     Private Const ServerKey As String = "Software\Melranex\DVSB\Server"
@@ -145,6 +145,18 @@ Public Class RestoreExportIndexTests
         f.Show()
         Boxes.Find(Of DevExpress.XtraTab.XtraTabControl)(f, "tcServer").SelectedTabPage = Boxes.Find(Of DevExpress.XtraTab.XtraTabPage)(f, "tpUsers")
         Assert.Contains("ADMIN", Rows(View(f, "gdUsers"), "USERNAME"))
+        f.Dispose()
+    End Sub
+
+    ' 11. The Profiles/Indexes tab opened by its header lists the profiles and the indexes, as its tree node does.
+    <Fact>
+    Public Sub ProfilesTabListsProfilesAndIndexesWhenOpened()
+        SqlServerFixture.Scalar("DELETE FROM PROPERTIES WHERE PROPERTYID='PP0911'; INSERT INTO PROFILE (PROFILEID,PROFILENAME) VALUES ('PR0001','Invoices'); INSERT INTO PROPERTIES (PROPERTYID,PROPERTYNAME,DATATYPE) VALUES ('PP0911','Due date','DATE')")
+        Dim f As New frmServer
+        f.Show()
+        Boxes.Find(Of DevExpress.XtraTab.XtraTabControl)(f, "tcServer").SelectedTabPage = Boxes.Find(Of DevExpress.XtraTab.XtraTabPage)(f, "tpProfile")
+        Assert.Equal({"Invoices"}, Rows(View(f, "gdProfile"), "PROFILENAME"))
+        Assert.Contains("Due date", Rows(View(f, "gdProperty"), "PROPERTYNAME"))
         f.Dispose()
     End Sub
 End Class
