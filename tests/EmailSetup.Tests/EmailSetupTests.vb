@@ -86,6 +86,22 @@ Public Class EmailSetupTests
         Assert.Equal(50, CInt(SqlServerFixture.Scalar("SELECT TAGPARAM FROM SERVERSETTINGS WHERE TAGNAME='DOCEXPORT'")))
     End Sub
 
+    ' With no recipient stored the box shows its hint; addresses typed in the form the hint shows are taken.
+    <Fact>
+    Public Sub RecipientsTypedAsTheHintShowsThemAreTaken()
+        SqlServerFixture.Scalar("UPDATE SERVERSETTINGS SET TAGVAL='' WHERE TAGNAME='EMAILTO'")
+        Dim a As Global.EmailSetup.EmailAlert = Host(New Global.EmailSetup.EmailAlert)
+        Dim sendTo As TextEdit = Boxes.Find(Of TextEdit)(a, "txtTO")
+        Dim typed As String = sendTo.Text.Replace("example.com", "corp.example")
+        sendTo.Text = typed
+        Dim b As New Boxes
+        Boxes.Find(Of SimpleButton)(a, "btnApplyEmailAlert").PerformClick()
+        b.Dispose()
+        a.ParentForm.Dispose()
+        Assert.Equal({Boxes.Msg("EA9")}, b.Texts)
+        Assert.Equal(typed, SqlServerFixture.Scalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='EMAILTO'"))
+    End Sub
+
     <Fact>
     Public Sub BroadcastNeedsASubjectAndReachesEveryActiveUserWithAnAddress()
         Dim a As Global.EmailSetup.EmailAlert = Host(New Global.EmailSetup.EmailAlert)
