@@ -1034,7 +1034,7 @@ Public Class setupStatus
 
             If objDB.blnConOpen = True Then
                 objFileStream = New System.IO.FileStream(Application.StartupPath & "\DefaultFiles\" & FileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-                ReDim data(objFileStream.Length)
+                ReDim data(objFileStream.Length - 1)
                 objFileStream.Position = 0
                 objFileStream.Read(data, 0, objFileStream.Length)
                 objFileStream.Close()
@@ -1182,7 +1182,7 @@ Public Class setupStatus
 
             If objDB.blnConOpen = True Then
                 objFileStream = New System.IO.FileStream(Application.StartupPath & "\DefaultFiles\" & FileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-                ReDim data(objFileStream.Length)
+                ReDim data(objFileStream.Length - 1)
                 objFileStream.Position = 0
                 objFileStream.Read(data, 0, objFileStream.Length)
                 objFileStream.Close()
@@ -1290,7 +1290,7 @@ Public Class setupStatus
             Dim objFileStream As System.IO.FileStream
             Dim data() As Byte
             objFileStream = New System.IO.FileStream(Application.StartupPath & "\DefaultFiles\FOLDERICON\Folder01.gif", System.IO.FileMode.Open, System.IO.FileAccess.Read)
-            ReDim data(objFileStream.Length)
+            ReDim data(objFileStream.Length - 1)
             objFileStream.Position = 0
             objFileStream.Read(data, 0, objFileStream.Length)
             objFileStream.Close()
@@ -1305,7 +1305,7 @@ Public Class setupStatus
             data = Nothing
 
             objFileStream = New System.IO.FileStream(Application.StartupPath & "\DefaultFiles\CABINETICON\Cabinet01.gif", System.IO.FileMode.Open, System.IO.FileAccess.Read)
-            ReDim data(objFileStream.Length)
+            ReDim data(objFileStream.Length - 1)
             objFileStream.Position = 0
             objFileStream.Read(data, 0, objFileStream.Length)
             objFileStream.Close()
@@ -1324,7 +1324,7 @@ Public Class setupStatus
             Dim filePath As String
             For Each filePath In filePaths
                 objFileStream = New System.IO.FileStream(filePath, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-                ReDim data(objFileStream.Length)
+                ReDim data(objFileStream.Length - 1)
                 objFileStream.Position = 0
                 objFileStream.Read(data, 0, objFileStream.Length)
                 objFileStream.Close()
@@ -1342,7 +1342,7 @@ Public Class setupStatus
             filePaths = System.IO.Directory.GetFiles(Application.StartupPath & "\DefaultFiles\CABINETICON", "*.png")
             For Each filePath In filePaths
                 objFileStream = New System.IO.FileStream(filePath, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-                ReDim data(objFileStream.Length)
+                ReDim data(objFileStream.Length - 1)
                 objFileStream.Position = 0
                 objFileStream.Read(data, 0, objFileStream.Length)
                 objFileStream.Close()
@@ -1360,7 +1360,7 @@ Public Class setupStatus
             filePaths = System.IO.Directory.GetFiles(Application.StartupPath & "\DefaultFiles\CABINETICON10.7", "*.png")
             For Each filePath In filePaths
                 objFileStream = New System.IO.FileStream(filePath, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-                ReDim data(objFileStream.Length)
+                ReDim data(objFileStream.Length - 1)
                 objFileStream.Position = 0
                 objFileStream.Read(data, 0, objFileStream.Length)
                 objFileStream.Close()
@@ -1378,7 +1378,7 @@ Public Class setupStatus
             Array.Sort(filePaths)
             For Each filePath In filePaths
                 objFileStream = New System.IO.FileStream(filePath, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-                ReDim data(objFileStream.Length)
+                ReDim data(objFileStream.Length - 1)
                 objFileStream.Position = 0
                 objFileStream.Read(data, 0, objFileStream.Length)
                 objFileStream.Close()
@@ -1393,7 +1393,7 @@ Public Class setupStatus
                 data = Nothing
             Next filePath
             objFileStream = New System.IO.FileStream(Application.StartupPath & "\DefaultFiles\Sample_Invoice.tif", System.IO.FileMode.Open, System.IO.FileAccess.Read)
-            ReDim data(objFileStream.Length)
+            ReDim data(objFileStream.Length - 1)
             objFileStream.Position = 0
             objFileStream.Read(data, 0, objFileStream.Length)
             objFileStream.Close()

@@ -98,4 +98,23 @@ Public Class SetupTests
             Assert.Equal(6, CInt(New SqlCommand("SELECT COUNT(*) FROM CONTAINER C JOIN FOLDERSTRUCTURE F ON F.FOLDERID = C.FOLDERID JOIN PROFILE P ON P.PROFILEID = C.PROFID WHERE F.FOLDERNAME = 'Getting Started' AND P.PROFILENAME = 'General'", c).ExecuteScalar()))
         End Using
     End Sub
+
+    ' Setup stores its icons and sample documents whole: each stored size is its file's size.
+    <Fact>
+    Public Sub IconsAndSampleDocumentsAreStoredWithTheirFilesSize()
+        Assert.Equal("lblSuccess", RunSetup("SIZEDB", "General"))
+        Dim files As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DefaultFiles")
+        Using c As New SqlConnection(SqlServerFixture.ConnectionString.Replace("Initial Catalog=DVSB", "Initial Catalog=SIZEDB"))
+            c.Open()
+            Assert.Equal(File.ReadAllBytes(Path.Combine(files, "FOLDERICON", "Folder01.gif")), CType(New SqlCommand("SELECT ICON FROM ICONMASTER WHERE ICONID=1", c).ExecuteScalar(), Byte()))
+            Using r As SqlDataReader = New SqlCommand("SELECT FILENAME, FILESIZE FROM CONTAINER", c).ExecuteReader()
+                Dim n As Integer = 0
+                While r.Read()
+                    Assert.Equal(New FileInfo(Path.Combine(files, CStr(r(0)))).Length, CLng(r(1)))
+                    n += 1
+                End While
+                Assert.NotEqual(0, n)
+            End Using
+        End Using
+    End Sub
 End Class
