@@ -298,7 +298,7 @@ Imports Microsoft.SqlServer.Management.Common
 
             ' /codebase records the DLL's file path in the COM registration, and /tlb writes the
             ' type library next to it. Uninstall reverses this with RegAsm /u.
-            strPath = """" & appPath + "RegAsm.exe" & """ """ & appPath + "dvValid.dll" & """ /tlb:""" & appPath + "dvValid.tlb" & """ /codebase"""
+            strPath = """" & appPath + "RegAsm.exe" & """ """ & appPath + "dvValid.dll" & """ /tlb:""" & appPath + "dvValid.tlb" & """ /codebase"
             Shell(strPath, AppWinStyle.Hide, True)
  
             EnableIndexEML()
@@ -1118,14 +1118,12 @@ Imports Microsoft.SqlServer.Management.Common
     End Sub
     ''' <summary>
     ''' appPath always ends with "\", because every caller appends file names straight onto it. For
-    ''' example, "C:\Apps\Server\Setup.dll" becomes "C:\Apps\Server\". StrConv changes the letter
-    ''' case of the path, which Windows paths ignore.
+    ''' example, "C:\Apps\Server\Setup.dll" becomes "C:\Apps\Server\". The path keeps its letter case.
     ''' </summary>
     Public Sub Applocation()
         Try
 
             appPath = Reflection.Assembly.GetExecutingAssembly.Location
-            appPath = StrConv(appPath, vbProperCase)
             appPath = System.IO.Path.GetDirectoryName(appPath) & "\"
         Catch ex As Exception
             If show_error Then MessageBox.Show(ex.ToString)
