@@ -13,8 +13,7 @@ Imports Microsoft.Win32
 '              nothing), then the class's Install with the install context (ALLUSERS, the assembly's path) and a new
 '              state dictionary, kept beside the program as the installer keeps it;
 '   uninstall  the class's Uninstall with that state dictionary.
-' Message boxes are answered OK (their first line is printed); the uninstall dialog is the user's. Then the values under
-' Software\Melranex\DVSB\Server are printed.
+' Message boxes and the uninstall dialog are the user's. Then the values under Software\Melranex\DVSB\Server are printed.
 ' Usage: ServerSetup.exe install|uninstall FOLDER
 Module Program
     Private Const ServerKey As String = "Software\Melranex\DVSB\Server"
@@ -29,9 +28,6 @@ Module Program
             AppDomain.Unload(domain)
             Return
         End If
-        Dim tmr As New Timer With {.Interval = 300}
-        AddHandler tmr.Tick, AddressOf AnswerBoxes
-        tmr.Start()
         Dim exe As String = Path.Combine(folder, "dvSvrMgr.exe"), stateFile As String = Path.Combine(folder, "dvSvrMgr.InstallState")
         Dim state As New Hashtable
         If args(0) = "install" Then
@@ -69,12 +65,5 @@ Module Program
                 Console.WriteLine("  " & name & " = " & CStr(key.GetValue(name)))
             Next
         End Using
-    End Sub
-
-    Private Sub AnswerBoxes()
-        For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Visible AndAlso o.GetType().Name = "MessageBoxForm").ToArray
-            Console.WriteLine("message: " & CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)).Split(ChrW(10))(0))
-            f.DialogResult = DialogResult.OK
-        Next
     End Sub
 End Module
