@@ -35,13 +35,13 @@ Partial Public Class ProfileProperty
                     ' searched as well.
                     If dsFl_Prof.Tables.Count > 0 Then
                         If intcountrow = 0 And dsFl_Prof.Tables("PROPERTIES").Rows.Count > 0 Then
-                            intcountrow = (From n As DataRow In dsFl_Prof.Tables("PROPERTIES") Where n("PROPERTYID") = strpropid And n("PROPERTYVALUE") = strpropval Select n).Count
+                            intcountrow = (From n As DataRow In dsFl_Prof.Tables("PROPERTIES") Where n("PROPERTYID") = strpropid And n("PROPERTYVALUE").ToString = strpropval Select n).Count
                         End If
                     End If
                 End If
                 ' Optionally also checks the values currently in the grid's own table.
                 If intcountrow = 0 And blnchkinternal = True Then
-                    intcountrow = (From n As DataRow In dtProp Where n("PROPERTYID") = strpropid And n("PROPERTYVALUE") = strpropval Select n).Count
+                    intcountrow = (From n As DataRow In dtProp Where n("PROPERTYID") = strpropid And n("PROPERTYVALUE").ToString = strpropval Select n).Count
                 End If
             End If
             If intcountrow = 0 Then

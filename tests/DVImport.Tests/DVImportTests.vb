@@ -99,6 +99,40 @@ Public Class DVImportTests
         SqlServerFixture.Scalar("DELETE FROM CONTAINER")
     End Sub
 
+    ' Two files filed with a profile whose date index is left empty: no error box of the index grid (the program shows
+    ' its errors), each with its index value.
+    <Fact>
+    Public Sub FilesWithAnEmptyDateIndexAreImportedWithoutABox()
+        Dim a As String = NewFile("one.txt", "one"), b As String = NewFile("two.txt", "two")
+        SqlServerFixture.Scalar("INSERT INTO PROPERTIES (PROPERTYID,PROPERTYNAME,DATATYPE) VALUES ('PP0097','Due','Date')")
+        SqlServerFixture.Scalar("INSERT INTO PROFILEPROPERTIES (PROFILEID,PROPERTYID,ORDERNO,SEQUENCE) VALUES ('PR0001','PP0097',2,2)")
+        Dim texts As List(Of String) = Nothing
+        GalbeRio.ModMain.show_error = True
+        Try
+            Using bx As New Boxes
+                bx.On(Of frmAddFileFolder)(Sub(f)
+                                               Using bp As New Boxes
+                                                   bp.On(Pick("CB00000001\FD00000001", "Repository\Main\Invoices"))
+                                                   Invoke(f, "cmdPath_ButtonClick", f.cmdPath, Nothing)
+                                               End Using
+                                               Boxes.Find(Of LookUpEdit)(f, "lkpProfile").EditValue = "PR0001"
+                                               ' the date typed and emptied again: its editor posts nothing
+                                               f.PropProf.gvProfile.SetRowCellValue(f.PropProf.gvProfile.LocateByValue("PROPERTYID", "PP0097"), "PROPERTYVALUE", Nothing)
+                                               f.cmdImport.PerformClick()
+                                           End Sub)
+                Call New clsIPC().MessageParse("SENDTODVSB?" & a & "?" & b)
+                texts = bx.Texts
+            End Using
+        Finally
+            GalbeRio.ModMain.show_error = False
+            SqlServerFixture.Scalar("DELETE FROM PROFILEPROPERTIES WHERE PROPERTYID='PP0097'")
+            SqlServerFixture.Scalar("DELETE FROM PROPERTIES WHERE PROPERTYID='PP0097'")
+        End Try
+        Assert.DoesNotContain(texts, Function(t) t.Contains("ProfileProperty"))
+        Assert.Equal(2, CInt(SqlServerFixture.Scalar("SELECT COUNT(DISTINCT C.FILENAME) FROM FILEPROPERTIES P INNER JOIN CONTAINER C ON C.FILEID=P.FILEID WHERE C.FILENAME IN ('one.txt','two.txt') AND P.PROPERTYID='PP0001' AND P.PROPERTYVALUE='REF-1'")))
+        SqlServerFixture.Scalar("DELETE FROM CONTAINER")
+    End Sub
+
     ' A folder tree: its folders are made under the destination and each file goes into its own folder.
     <Fact>
     Public Sub AFolderTreeIsFiledWithItsFolders()

@@ -213,7 +213,8 @@ namespace DevExpress.XtraGrid.Views.Base
             if (IsMain && h < Dgv.Rows.Count) Dgv.InvalidateRow(h);
             // the open editor of that cell shows the value set into it (and so posts it, not its old text, when it closes)
             if (editor != null && h == editRow && column.FieldName == editCol?.FieldName) editor.EditValue = value;
-            RaiseCellValueChanged(new CellValueChangedEventArgs(h, column, value));
+            // the event carries the value as the row holds it (an emptied cell of a table: DBNull)
+            RaiseCellValueChanged(new CellValueChangedEventArgs(h, column, row is DataRowView ? value ?? DBNull.Value : value));
         }
         public void SetFocusedRowCellValue(string fieldName, object value) => SetRowCellValue(FocusedRowHandle, fieldName, value);
         public void SetFocusedRowCellValue(GridColumn column, object value) => SetRowCellValue(FocusedRowHandle, column, value);
