@@ -3,8 +3,8 @@ Imports DevExpress.XtraEditors
 Imports DVImport
 
 ''' <summary>
-''' The import dialog's user/group index (Owner) of the profile: its lookup, whose first row is blank (no picture),
-''' opens in the index grid and its pick is filed with the document.
+''' The import dialog's index grid: the user/group index (Owner) of the profile, whose lookup's first row is blank (no
+''' picture), opens and its pick is filed with the document; a typed amount and list entry are filed.
 ''' </summary>
 <Collection("db")>
 Public Class OwnerLookupTests
@@ -19,12 +19,16 @@ Public Class OwnerLookupTests
         Next
     End Sub
 
-    ' A key as the keyboard sends it, to the control that has the focus.
-    Private Shared Sub Press(ByVal key As Keys)
+    ' A key as the keyboard sends it, to the control that has the focus (a text box takes its character).
+    Private Shared Sub Press(ByVal key As Keys, Optional ByVal ch As Char = Nothing)
         Dim target As Control = Application.OpenForms.Cast(Of Form).Select(Function(f) FocusedIn(f)).FirstOrDefault(Function(c) c IsNot Nothing)
-        For Each m As String In {"OnKeyDown", "OnKeyUp"}
-            GetType(Control).GetMethod(m, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {New KeyEventArgs(key)})
-        Next
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {New KeyEventArgs(key)})
+        If ch <> Nothing Then
+            Dim e As New KeyPressEventArgs(ch)
+            GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {e})
+            If Not e.Handled AndAlso TypeOf target Is TextBox Then CType(target, TextBox).SelectedText = ch
+        End If
+        GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {New KeyEventArgs(key)})
         Wait(1)
     End Sub
 
@@ -87,5 +91,67 @@ Public Class OwnerLookupTests
         End Try
         Assert.Empty(errors)
         Assert.Equal("UR0001", owner)
+    End Sub
+
+    ' Typed into the currency cell (Amount) and the list cell (Region), each ended with Enter: the amount is filed as
+    ' typed, the list cell with the entry its typed text finds.
+    <Fact>
+    Public Sub TypedAmountAndListEntryAreFiled()
+        Dim a As String = Path.Combine(Path.GetTempPath(), "cells-" & Guid.NewGuid.ToString("N") & ".txt")
+        File.WriteAllText(a, "cells memo")
+        Dim values As New List(Of String)
+        Using c As New SqlClient.SqlConnection(SqlServerFixture.ConnectionString)
+            c.Open()
+            For Each sql As String In {"INSERT INTO MASK (MASKID,MASKNAME,MASKTYPE,EDITMASK,SAMPLE) VALUES ('MK0096','cur','NUMERIC_MASK','$#####0.00','C2#$#M6')",
+                                       "INSERT INTO PROPERTIES (PROPERTYID,PROPERTYNAME,DATATYPE,MASKID) VALUES ('PP0096','Amount','Numeric','MK0096'),('PP0095','Region','Static',NULL)",
+                                       "INSERT INTO PROFILEPROPERTIES (PROFILEID,PROPERTYID,ORDERNO,SEQUENCE) VALUES ('PR0001','PP0096',2,2),('PR0001','PP0095',3,3)",
+                                       "INSERT INTO PROPERTYVALUE (PID,PROPERTYID,PROPERTYVALUE) VALUES (1,'PP0095','East'),(2,'PP0095','North')"}
+                SqlServerFixture.Exec(c, sql)
+            Next
+        End Using
+        Try
+            Using bx As New Boxes
+                bx.On(Of frmAddFileFolder)(Sub(f)
+                                               Using b As New Boxes
+                                                   b.On(Of OpenVault.frmOpenvault)(Sub(ov) VaultUser.Pick(ov, "Main", "Invoices"))
+                                                   GetType(frmAddFileFolder).GetMethod("cmdPath_ButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).Invoke(f, {f.cmdPath, Nothing})
+                                               End Using
+                                               Boxes.Find(Of LookUpEdit)(f, "lkpProfile").EditValue = "PR0001"
+                                               Dim gv = f.PropProf.gvProfile
+                                               For Each cell As String() In {({"PP0096", "1250.50"}), ({"PP0095", "North"})}
+                                                   gv.FocusedRowHandle = gv.LocateByValue("PROPERTYID", cell(0))
+                                                   gv.FocusedColumn = gv.Columns("PROPERTYVALUE")
+                                                   f.Activate()
+                                                   f.PropProf.gdProfile.Focus()
+                                                   gv.ShowEditor()
+                                                   Wait(3)
+                                                   For Each ch As Char In cell(1)
+                                                       Press(If(ch = "."c, Keys.OemPeriod, CType(AscW(Char.ToUpper(ch)), Keys)), ch)
+                                                   Next
+                                                   Press(Keys.Enter)
+                                               Next
+                                               f.cmdImport.Focus()
+                                               f.cmdImport.PerformClick()
+                                           End Sub)
+                Call New clsIPC().MessageParse("SENDTODVSB?" & a)
+            End Using
+            Using c As New SqlClient.SqlConnection(SqlServerFixture.ConnectionString), cmd As New SqlClient.SqlCommand("SELECT PROPERTYVALUE FROM FILEPROPERTIES WHERE PROPERTYID IN ('PP0096','PP0095') AND FILEID IN (SELECT FILEID FROM CONTAINER WHERE FILENAME=@p0) ORDER BY PROPERTYID DESC", c)
+                c.Open()
+                cmd.Parameters.AddWithValue("@p0", Path.GetFileName(a))
+                Using r = cmd.ExecuteReader()
+                    While r.Read() : values.Add(r(0).ToString) : End While
+                End Using
+            End Using
+        Finally
+            Using c As New SqlClient.SqlConnection(SqlServerFixture.ConnectionString)
+                c.Open()
+                For Each sql As String In {"DELETE FROM FILEPROPERTIES WHERE FILEID IN (SELECT FILEID FROM CONTAINER WHERE FILENAME=@p0)", "DELETE FROM CONTAINER WHERE FILENAME=@p0",
+                                           "DELETE FROM PROFILEPROPERTIES WHERE PROPERTYID IN ('PP0096','PP0095')", "DELETE FROM PROPERTIES WHERE PROPERTYID IN ('PP0096','PP0095')",
+                                           "DELETE FROM PROPERTYVALUE WHERE PROPERTYID='PP0095'", "DELETE FROM MASK WHERE MASKID='MK0096'"}
+                    SqlServerFixture.Exec(c, sql, Path.GetFileName(a))
+                Next
+            End Using
+        End Try
+        Assert.Equal({"1250.50", "North"}, values)
     End Sub
 End Class

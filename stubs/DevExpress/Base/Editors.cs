@@ -109,7 +109,8 @@ namespace DevExpress.XtraEditors
 
         protected internal bool ChangeEditValue(object value, bool fromUser)
         {
-            if (ReferenceEquals(value, editValue) || (value != null && value.Equals(editValue) && value.GetType() == editValue?.GetType())) { UpdateDisplay(); return true; }
+            // a number typed with more decimals (1250.50 after 1250.5) is a new value: it keeps them as typed
+            if (ReferenceEquals(value, editValue) || (value != null && value.Equals(editValue) && value.GetType() == editValue?.GetType() && value.ToString() == editValue.ToString())) { UpdateDisplay(); return true; }
             var e = new ChangingEventArgs(editValue, value);
             OnEditValueChanging(e);
             if (e.Cancel) { UpdateDisplay(); return false; }
@@ -510,13 +511,29 @@ namespace DevExpress.XtraEditors
             CheckAutoSearchText(false);
         }
         protected virtual void CheckAutoSearchText(bool emptyAutoSearchText) { if (emptyAutoSearchText) AutoSearchText = ""; }
+        // a key typed into a lookup whose text box takes no typing searches its list (FindItem): the entry the typed text finds
+        // is chosen (a key that finds none is dropped), shown in the open list, which the first key opens under ImmediatePopup;
+        // a space before any text is no search (it opens the list)
+        protected override void OnKeyPress(KeyPressEventArgs e)
+        {
+            base.OnKeyPress(e);
+            if (e.Handled || Properties.TextEditStyle != TextEditStyles.DisableTextEditor || Properties.ReadOnly || char.IsControl(e.KeyChar) || AutoSearchText.Length == 0 && e.KeyChar == ' ') return;
+            e.Handled = true;
+            var i = FindItem(AutoSearchText + e.KeyChar, 0);
+            if (i < 0) return;
+            AutoSearchText += e.KeyChar; picked = false;
+            ChangeEditValue(Properties.GetDataSourceValue(Properties.ValueMember, i), true);
+            CheckAutoSearchText(false);
+            if (IsPopupOpen) FocusItem(i); else if (Properties.ImmediatePopup) ShowPopup();
+        }
+        protected virtual void FocusItem(int i) { }
         protected virtual int FindItem(string text, int startIndex)
         {
             var l = Properties.List; if (l == null || text == null) return -1;
             for (int i = Math.Max(0, startIndex); i < l.Count; i++) if (Convert.ToString(ListHelper.Value(l[i], Properties.DisplayMember)).StartsWith(text, StringComparison.CurrentCultureIgnoreCase)) return i;
             return -1;
         }
-        protected override void OnLeave(EventArgs e) { AcceptText(); base.OnLeave(e); }
+        protected override void OnLeave(EventArgs e) { AcceptText(); CheckAutoSearchText(true); base.OnLeave(e); }
         protected override void OnValidating(CancelEventArgs e) { AcceptText(); base.OnValidating(e); }
         internal bool picked;   // a row chosen in the open list (a click, the arrow keys)
         // text typed into the box while no row was chosen in the list: the list closes with it, as the editor's validation takes it
@@ -575,6 +592,7 @@ namespace DevExpress.XtraEditors
             if (i >= 0 && i < view.Items.Count) { view.Items[i].Selected = view.Items[i].Focused = true; view.Items[i].EnsureVisible(); }
             picked = true; return true;
         }
+        protected override void FocusItem(int i) { view.Items[i].Selected = view.Items[i].Focused = true; view.Items[i].EnsureVisible(); }
         protected internal override object PopupResult() => TakeTypedText() ? EditValue : view != null && view.SelectedItems.Count > 0 ? Properties.GetDataSourceValue(Properties.ValueMember, (int)view.SelectedItems[0].Tag) : EditValue;
     }
 
@@ -647,11 +665,19 @@ namespace DevExpress.XtraEditors
             return v;
         }
         protected override void Spin(bool up) => ChangeEditValue(Limit(Value + (up ? Properties.Increment : -Properties.Increment)), true);
+        bool typing;
+        // the value follows the text being typed, which stays as typed (the box shows the formatted value once left)
         protected override void OnBoxTextChanged()
         {
-            if (decimal.TryParse(box.Text, out var d)) ChangeEditValue(d, true);
-            else if (box.Text.Trim().Length == 0) ChangeEditValue(0m, true);
+            typing = true;
+            try
+            {
+                if (decimal.TryParse(box.Text, out var d)) ChangeEditValue(d, true);
+                else if (box.Text.Trim().Length == 0) ChangeEditValue(0m, true);
+            }
+            finally { typing = false; }
         }
+        protected override void UpdateDisplay() { if (!typing) base.UpdateDisplay(); }
         protected override void OnLeave(EventArgs e) { ChangeEditValue(Limit(Value), true); base.OnLeave(e); }
         public event EventHandler ValueChanged { add => Properties.EditValueChanged += value; remove => Properties.EditValueChanged -= value; }
     }

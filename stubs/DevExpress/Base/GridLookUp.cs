@@ -67,6 +67,7 @@ namespace DevExpress.XtraEditors
             if (h >= 0 && h < v.RowCount) v.FocusedRowHandle = h;
             picked = true; return true;
         }
+        protected override void FocusItem(int i) => Properties.PopupView.FocusedRowHandle = i;
         protected internal override object PopupResult()
         {
             // the list's row of a typed value becomes its chosen row
