@@ -235,7 +235,7 @@ Partial Public Class Search
                 Dim strCrit As String = (sp.Criteria & "").Trim.ToUpperInvariant.Replace("IS ", "").Replace(" TO", "")
                 Select Case strCrit
                     Case "CONTAINS" : strTest = "P.PROPERTYVALUE LIKE " & Lit("%" & sp.PropertyValue & "%")
-                    Case "IS", "=", "EQUAL" : strTest = "P.PROPERTYVALUE=" & Lit(sp.PropertyValue)
+                    Case "IS", "=", "EQUAL" : strTest = If(UCase(sp.DataType) = "DATE", DateTest("P.PROPERTYVALUE", strCrit, sp.PropertyValue), "P.PROPERTYVALUE=" & Lit(sp.PropertyValue))
                     Case Else : strTest = DateTest("P.PROPERTYVALUE", strCrit, sp.PropertyValue)
                 End Select
                 strOne &= " AND EXISTS (SELECT 1 FROM " & table & " P WHERE P." & key & "=F." & key & " AND P.PROPERTYID=" & Lit(sp.Propertyid) & " AND " & strTest & ")"

@@ -187,6 +187,52 @@ Public Class OpenVaultTests
         f.Dispose()
     End Sub
 
+    ' The date index "Received" Is a day, stored as the import stores a date (3/15/2025): the documents of that day.
+    <Fact>
+    Public Sub FindsByAnIndexDateThatIsADay()
+        SqlServerFixture.Scalar("UPDATE FILEPROPERTIES SET PROPERTYVALUE='3/15/2025' WHERE FILEID='FL00000002' AND PROPERTYID='PP0001'")
+        Dim f As frmOpenvault = Open("ONLYFILES")
+        Dim popup As DevExpress.XtraEditors.PopupContainerEdit = CType(IndexEditor(f, "PR0001", "PP0001"), DevExpress.XtraEditors.PopupContainerEdit)
+        popup.ShowPopup()
+        Dim pnl As Control = popup.Properties.PopupControl
+        CType(pnl.Controls(0), DevExpress.XtraEditors.LookUpEdit).EditValue = "IS"
+        CType(pnl.Controls(1), DevExpress.XtraEditors.DateEdit).EditValue = New Date(2025, 3, 15)
+        popup.ClosePopup()
+        f.btnOk.PerformClick()
+        Assert.Equal({"april.pdf"}, Items(f))
+        f.Dispose()
+    End Sub
+
+    ' "Greater than" clicked in the date popup's operator list (a click as the X server delivers it, through the message
+    ' queue), a day typed: the popup stays open and the search finds the documents after that day.
+    <Fact>
+    Public Sub FindsByAnIndexDateGreaterThanClickedInThePopup()
+        Dim f As frmOpenvault = Open("ONLYFILES")
+        Dim popup As DevExpress.XtraEditors.PopupContainerEdit = CType(IndexEditor(f, "PR0001", "PP0001"), DevExpress.XtraEditors.PopupContainerEdit)
+        popup.ShowPopup()
+        Dim pnl As Control = popup.Properties.PopupControl
+        Dim criteria As DevExpress.XtraEditors.LookUpEdit = CType(pnl.Controls(0), DevExpress.XtraEditors.LookUpEdit)
+        criteria.ShowPopup()
+        Dim list As ListView = CType(CType(criteria.PopupWindow, Form).Controls(0), ListView)
+        Dim row As Drawing.Rectangle = list.Items.Cast(Of ListViewItem).First(Function(i) i.Text = ">").Bounds
+        Dim inner As Control = CType(GetType(ListView).GetField("item_control", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(list), Control)
+        Dim xplat As Type = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI"), msg As Type = GetType(Control).Assembly.GetType("System.Windows.Forms.Msg")
+        For Each m As Integer In {&H201, &H202}
+            xplat.GetMethod("PostMessage", BindingFlags.NonPublic Or BindingFlags.Static, Nothing, {GetType(IntPtr), msg, GetType(IntPtr), GetType(IntPtr)}, Nothing).Invoke(Nothing, {inner.Handle, [Enum].ToObject(msg, m), New IntPtr(If(m = &H201, 1, 0)), New IntPtr((row.Y + 3) << 16 Or (row.X + 5))})
+        Next
+        For i As Integer = 1 To 5
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Next
+        Dim day As DevExpress.XtraEditors.DateEdit = CType(pnl.Controls(1), DevExpress.XtraEditors.DateEdit)
+        day.MaskBox.Focus()
+        day.MaskBox.Text = Today.AddDays(-30).ToShortDateString
+        popup.ClosePopup()
+        f.btnOk.PerformClick()
+        Assert.Equal({"march.pdf"}, Items(f))
+        f.Dispose()
+    End Sub
+
     ' The user/group index "Owner" of the profile "Contract": bob picked in its lookup.
     <Fact>
     Public Sub FindsByOwner()

@@ -377,10 +377,12 @@ namespace DevExpress.XtraEditors
         // and when a mouse button goes down outside the editor and its drop-down (the real control watches the mouse)
         bool IMessageFilter.PreFilterMessage(ref Message m)
         {
-            if ((m.Msg == 0x201 || m.Msg == 0x204 || m.Msg == 0x207) && IsPopupOpen && !(FromChildHandle(m.HWnd) is Control c && (c == this || Contains(c) || c == form || form.Contains(c))))
+            if ((m.Msg == 0x201 || m.Msg == 0x204 || m.Msg == 0x207) && IsPopupOpen && !(FromChildHandle(m.HWnd) is Control c && Holds(c)))
                 ClosePopup(AcceptOnOutsideClick ? PopupCloseMode.Normal : PopupCloseMode.Cancel);
             return false;
         }
+        // a control of the editor, of its drop-down, or of a drop-down opened from an editor in it (the date popup's operator list)
+        bool Holds(Control c) => c == this || Contains(c) || form != null && (c == form || form.Contains(c) || c.FindForm() is Popup.PopupBaseForm p && p != form && Holds(p.OwnerEdit));
         public void ClosePopup() => ClosePopup(PopupCloseMode.Normal);
         protected internal void ClosePopup(PopupCloseMode mode)
         {
@@ -388,6 +390,8 @@ namespace DevExpress.XtraEditors
             Application.RemoveMessageFilter(this);
             if (!IsPopupOpen) return;
             var accept = mode != PopupCloseMode.Cancel;
+            // an editor in the drop-down takes the text typed into it (a date) as the focus leaves it
+            for (var c = accept ? form.ActiveControl : null; c != null && c != form; c = c.Parent) if (c is BaseEdit ed) { ed.DoValidate(); break; }
             var e = new CloseUpEventArgs(accept ? PopupResult() : EditValue, accept, mode);
             Properties.RaiseCloseUp(this, e);
             var f = form; form = null;
@@ -1131,7 +1135,8 @@ namespace DevExpress.XtraEditors.Popup
         protected override void OnDeactivate(EventArgs e)
         {
             base.OnDeactivate(e);
-            if (OwnerEdit.IsPopupOpen && OwnerEdit.PopupWindow == this) OwnerEdit.ClosePopup(OwnerEdit.AcceptOnOutsideClick ? DevExpress.XtraEditors.Controls.PopupCloseMode.Normal : DevExpress.XtraEditors.Controls.PopupCloseMode.Cancel);
+            // not when a drop-down opened from an editor in it takes the activation (the date popup's operator list, its calendar)
+            if (OwnerEdit.IsPopupOpen && OwnerEdit.PopupWindow == this && !Array.Exists(OwnedForms, f => f is PopupBaseForm)) OwnerEdit.ClosePopup(OwnerEdit.AcceptOnOutsideClick ? DevExpress.XtraEditors.Controls.PopupCloseMode.Normal : DevExpress.XtraEditors.Controls.PopupCloseMode.Cancel);
         }
     }
     public class PopupLookUpEditForm : PopupBaseForm { public PopupLookUpEditForm(PopupBaseEdit ownerEdit) : base(ownerEdit) { } }
