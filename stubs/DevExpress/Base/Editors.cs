@@ -109,7 +109,8 @@ namespace DevExpress.XtraEditors
 
         protected internal bool ChangeEditValue(object value, bool fromUser)
         {
-            if (ReferenceEquals(value, editValue) || (value != null && value.Equals(editValue) && value.GetType() == editValue?.GetType())) { UpdateDisplay(); return true; }
+            // a number typed with more decimals (1250.50 after 1250.5) is a new value: it keeps them as typed
+            if (ReferenceEquals(value, editValue) || (value != null && value.Equals(editValue) && value.GetType() == editValue?.GetType() && value.ToString() == editValue.ToString())) { UpdateDisplay(); return true; }
             var e = new ChangingEventArgs(editValue, value);
             OnEditValueChanging(e);
             if (e.Cancel) { UpdateDisplay(); return false; }
@@ -376,10 +377,12 @@ namespace DevExpress.XtraEditors
         // and when a mouse button goes down outside the editor and its drop-down (the real control watches the mouse)
         bool IMessageFilter.PreFilterMessage(ref Message m)
         {
-            if ((m.Msg == 0x201 || m.Msg == 0x204 || m.Msg == 0x207) && IsPopupOpen && !(FromChildHandle(m.HWnd) is Control c && (c == this || Contains(c) || c == form || form.Contains(c))))
+            if ((m.Msg == 0x201 || m.Msg == 0x204 || m.Msg == 0x207) && IsPopupOpen && !(FromChildHandle(m.HWnd) is Control c && Holds(c)))
                 ClosePopup(AcceptOnOutsideClick ? PopupCloseMode.Normal : PopupCloseMode.Cancel);
             return false;
         }
+        // a control of the editor, of its drop-down, or of a drop-down opened from an editor in it (the date popup's operator list)
+        bool Holds(Control c) => c == this || Contains(c) || form != null && (c == form || form.Contains(c) || c.FindForm() is Popup.PopupBaseForm p && p != form && Holds(p.OwnerEdit));
         public void ClosePopup() => ClosePopup(PopupCloseMode.Normal);
         protected internal void ClosePopup(PopupCloseMode mode)
         {
@@ -387,6 +390,8 @@ namespace DevExpress.XtraEditors
             Application.RemoveMessageFilter(this);
             if (!IsPopupOpen) return;
             var accept = mode != PopupCloseMode.Cancel;
+            // an editor in the drop-down takes the text typed into it (a date) as the focus leaves it
+            for (var c = accept ? form.ActiveControl : null; c != null && c != form; c = c.Parent) if (c is BaseEdit ed) { ed.DoValidate(); break; }
             var e = new CloseUpEventArgs(accept ? PopupResult() : EditValue, accept, mode);
             Properties.RaiseCloseUp(this, e);
             var f = form; form = null;
@@ -510,13 +515,29 @@ namespace DevExpress.XtraEditors
             CheckAutoSearchText(false);
         }
         protected virtual void CheckAutoSearchText(bool emptyAutoSearchText) { if (emptyAutoSearchText) AutoSearchText = ""; }
+        // a key typed into a lookup whose text box takes no typing searches its list (FindItem): the entry the typed text finds
+        // is chosen (a key that finds none is dropped), shown in the open list, which the first key opens under ImmediatePopup;
+        // a space before any text is no search (it opens the list)
+        protected override void OnKeyPress(KeyPressEventArgs e)
+        {
+            base.OnKeyPress(e);
+            if (e.Handled || Properties.TextEditStyle != TextEditStyles.DisableTextEditor || Properties.ReadOnly || char.IsControl(e.KeyChar) || AutoSearchText.Length == 0 && e.KeyChar == ' ') return;
+            e.Handled = true;
+            var i = FindItem(AutoSearchText + e.KeyChar, 0);
+            if (i < 0) return;
+            AutoSearchText += e.KeyChar; picked = false;
+            ChangeEditValue(Properties.GetDataSourceValue(Properties.ValueMember, i), true);
+            CheckAutoSearchText(false);
+            if (IsPopupOpen) FocusItem(i); else if (Properties.ImmediatePopup) ShowPopup();
+        }
+        protected virtual void FocusItem(int i) { }
         protected virtual int FindItem(string text, int startIndex)
         {
             var l = Properties.List; if (l == null || text == null) return -1;
             for (int i = Math.Max(0, startIndex); i < l.Count; i++) if (Convert.ToString(ListHelper.Value(l[i], Properties.DisplayMember)).StartsWith(text, StringComparison.CurrentCultureIgnoreCase)) return i;
             return -1;
         }
-        protected override void OnLeave(EventArgs e) { AcceptText(); base.OnLeave(e); }
+        protected override void OnLeave(EventArgs e) { AcceptText(); CheckAutoSearchText(true); base.OnLeave(e); }
         protected override void OnValidating(CancelEventArgs e) { AcceptText(); base.OnValidating(e); }
         internal bool picked;   // a row chosen in the open list (a click, the arrow keys)
         // text typed into the box while no row was chosen in the list: the list closes with it, as the editor's validation takes it
@@ -575,6 +596,7 @@ namespace DevExpress.XtraEditors
             if (i >= 0 && i < view.Items.Count) { view.Items[i].Selected = view.Items[i].Focused = true; view.Items[i].EnsureVisible(); }
             picked = true; return true;
         }
+        protected override void FocusItem(int i) { view.Items[i].Selected = view.Items[i].Focused = true; view.Items[i].EnsureVisible(); }
         protected internal override object PopupResult() => TakeTypedText() ? EditValue : view != null && view.SelectedItems.Count > 0 ? Properties.GetDataSourceValue(Properties.ValueMember, (int)view.SelectedItems[0].Tag) : EditValue;
     }
 
@@ -647,11 +669,19 @@ namespace DevExpress.XtraEditors
             return v;
         }
         protected override void Spin(bool up) => ChangeEditValue(Limit(Value + (up ? Properties.Increment : -Properties.Increment)), true);
+        bool typing;
+        // the value follows the text being typed, which stays as typed (the box shows the formatted value once left)
         protected override void OnBoxTextChanged()
         {
-            if (decimal.TryParse(box.Text, out var d)) ChangeEditValue(d, true);
-            else if (box.Text.Trim().Length == 0) ChangeEditValue(0m, true);
+            typing = true;
+            try
+            {
+                if (decimal.TryParse(box.Text, out var d)) ChangeEditValue(d, true);
+                else if (box.Text.Trim().Length == 0) ChangeEditValue(0m, true);
+            }
+            finally { typing = false; }
         }
+        protected override void UpdateDisplay() { if (!typing) base.UpdateDisplay(); }
         protected override void OnLeave(EventArgs e) { ChangeEditValue(Limit(Value), true); base.OnLeave(e); }
         public event EventHandler ValueChanged { add => Properties.EditValueChanged += value; remove => Properties.EditValueChanged -= value; }
     }
@@ -1105,7 +1135,8 @@ namespace DevExpress.XtraEditors.Popup
         protected override void OnDeactivate(EventArgs e)
         {
             base.OnDeactivate(e);
-            if (OwnerEdit.IsPopupOpen && OwnerEdit.PopupWindow == this) OwnerEdit.ClosePopup(OwnerEdit.AcceptOnOutsideClick ? DevExpress.XtraEditors.Controls.PopupCloseMode.Normal : DevExpress.XtraEditors.Controls.PopupCloseMode.Cancel);
+            // not when a drop-down opened from an editor in it takes the activation (the date popup's operator list, its calendar)
+            if (OwnerEdit.IsPopupOpen && OwnerEdit.PopupWindow == this && !Array.Exists(OwnedForms, f => f is PopupBaseForm)) OwnerEdit.ClosePopup(OwnerEdit.AcceptOnOutsideClick ? DevExpress.XtraEditors.Controls.PopupCloseMode.Normal : DevExpress.XtraEditors.Controls.PopupCloseMode.Cancel);
         }
     }
     public class PopupLookUpEditForm : PopupBaseForm { public PopupLookUpEditForm(PopupBaseEdit ownerEdit) : base(ownerEdit) { } }
