@@ -233,10 +233,13 @@ Partial Public Class Search
                 Dim strTest As String
                 ' the web pages store the criterion as its shown text (Is equal to, Is less than, ...)
                 Dim strCrit As String = (sp.Criteria & "").Trim.ToUpperInvariant.Replace("IS ", "").Replace(" TO", "")
-                Select Case strCrit
-                    Case "CONTAINS" : strTest = "P.PROPERTYVALUE LIKE " & Lit("%" & sp.PropertyValue & "%")
-                    Case "IS", "=", "EQUAL" : strTest = "P.PROPERTYVALUE=" & Lit(sp.PropertyValue)
-                    Case Else : strTest = DateTest("P.PROPERTYVALUE", strCrit, sp.PropertyValue)
+                ' a number or a date index compares its values as numbers or dates (an empty value is none)
+                Dim strType As String = (sp.DataType & "").ToUpperInvariant
+                Select Case True
+                    Case strCrit = "CONTAINS" : strTest = "P.PROPERTYVALUE LIKE " & Lit("%" & sp.PropertyValue & "%")
+                    Case strType = "NUMERIC" : strTest = "CONVERT(FLOAT,NULLIF(P.PROPERTYVALUE,'')) " & DateOp(strCrit) & " CONVERT(FLOAT," & Lit(sp.PropertyValue) & ")"
+                    Case strCrit = "IS" OrElse (strType <> "DATE" AndAlso (strCrit = "=" OrElse strCrit = "EQUAL")) : strTest = "P.PROPERTYVALUE=" & Lit(sp.PropertyValue)
+                    Case Else : strTest = DateTest("NULLIF(P.PROPERTYVALUE,'')", strCrit, sp.PropertyValue)
                 End Select
                 strOne &= " AND EXISTS (SELECT 1 FROM " & table & " P WHERE P." & key & "=F." & key & " AND P.PROPERTYID=" & Lit(sp.Propertyid) & " AND " & strTest & ")"
             End If

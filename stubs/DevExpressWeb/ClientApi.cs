@@ -135,7 +135,8 @@ namespace DevExpress.Web
       if (!o.c.enabled) o.SetEnabled(false);   // ClientEnabled = false
       if (e.tagName == 'SELECT' && !e.multiple && e.size < 2 && !e.querySelector('option[selected]')) e.selectedIndex = -1;   // a list with no value set has none chosen (the browser's first option is none)
       if (/Grid/.test(o.c.kind)) e.addEventListener('click', function (x) { var r = x.target.closest('tr[data-key]'); if (!r) return; var i = o.rows().indexOf(r); o.SetFocusedRowIndex(i); dx.posted = false; o.raise('FocusedRowChanged'); o.raise('RowClick', { visibleIndex: i }); if (dx.posted && !x.target.closest('input,a,button,select')) x.stopPropagation(); }, true);   // before the row's own post-back, which carries it (and which a post-back of the handlers replaces)
-      ['ValueChanged', 'TextChanged', 'CheckedChanged', 'SelectedIndexChanged'].forEach(function (n) { if (ev[n]) e.addEventListener('change', function () { o.raise(n, { processOnServer: false }); }); });
+      // (not one that the element's own onchange runs already: a combo's new selection, Editors.cs, which also runs where an UpdatePanel's update gives it no client object)
+      ['ValueChanged', 'TextChanged', 'CheckedChanged', 'SelectedIndexChanged'].forEach(function (n) { if (ev[n] && (e.getAttribute('onchange') || '').indexOf(ev[n]) < 0) e.addEventListener('change', function () { o.raise(n, { processOnServer: false }); }); });
       // a button's Click runs in the page's global scope (its inline onclick would see the form's fields under the controls' names)
       if (ev.Click && /Button/.test(o.c.kind)) e.onclick = function (x) { var a = o.raise('Click', { processOnServer: e.type == 'submit' }); if (!a.processOnServer) x.preventDefault(); };
       else if (ev.Click) e.addEventListener('click', function () { o.raise('Click', { processOnServer: false }); });

@@ -2044,9 +2044,9 @@ namespace EvlaVia
                 }
                 else
                 {
-                    // dsSaveSearch here is the DataSet that Page_Load read from
-                    // Session["DSSAVESEARCH"] for SID "R". It is refilled with the current UI
-                    // state and stored back under the same key.
+                    // The search is made again from the current UI state (a new DataSet, as the
+                    // search does) and stored back under Session["DSSAVESEARCH"].
+                    dsSaveSearch = new Classes.Search().CreateSaveSearch();
                     FilldsSaveSearch();
                     Session["DSSAVESEARCH"] = dsSaveSearch;
                     // The "#1" suffix is passed to the parent window together with SID. Its

@@ -65,10 +65,13 @@ namespace EvlaVia.Classes
                     var a = new SqlDataAdapter("SELECT * FROM SAVESEARCH WHERE SSNO = @SSNO", con);
                     a.SelectCommand.Parameters.AddWithValue("@SSNO", ssno ?? "");
                     a.Fill(dsSaveSearch.Tables["SAVESEARCH"]);
-                    var b = new SqlDataAdapter("SELECT * FROM SAVESEARCHPROFILE WHERE SSNO = @SSNO", con);
+                    // with the names and the index's type, as the search pages keep them
+                    var b = new SqlDataAdapter("SELECT S.*, PF.PROFILENAME, PR.PROPERTYNAME, PR.DATATYPE FROM SAVESEARCHPROFILE S LEFT JOIN PROFILE PF ON PF.PROFILEID = S.PROFILEID LEFT JOIN PROPERTIES PR ON PR.PROPERTYID = S.PROPERTYID WHERE S.SSNO = @SSNO", con);
                     b.SelectCommand.Parameters.AddWithValue("@SSNO", ssno ?? "");
                     b.Fill(dsSaveSearch.Tables["SSPROFILE"]);
                 }
+                // the saved search run is the search shown, which Refine search opens (AdvancedSearch.aspx?SID=R)
+                System.Web.HttpContext.Current.Session["DSSAVESEARCH"] = dsSaveSearch;
             }
             DataTable ss = dsSaveSearch.Tables["SAVESEARCH"];
             if (ss == null || ss.Rows.Count == 0) return null;

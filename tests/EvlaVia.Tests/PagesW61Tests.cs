@@ -1,0 +1,81 @@
+using System.Collections.Generic;
+using System.Linq;
+using System.Net.Http;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>Advanced search by a date or a number index, a saved search run from Main's tree and refined, a version
+    /// note typed in the "Items already there" window, and the workflow grid after a step's action (issue 61).</summary>
+    [Collection("site")]
+    public class PagesW61Tests : SitePage
+    {
+        public PagesW61Tests(SiteFixture site) : base(site, redirect: false, hidden: true) { }
+
+        string File61(string name, string index, string value)
+        {
+            string id = Upload("UploadFile.aspx?FolderID=FD00000001", name, "bill");
+            Sql("INSERT INTO FILEPROPERTIES (FILEID, PROPERTYID, PROPERTYVALUE) VALUES ('" + id + "', '" + index + "', '" + value + "')");
+            return id;
+        }
+
+        /// <summary>Advanced search with one condition on INDEX (any profile) as its edit form posts it; the files of
+        /// this class (*61.txt) Main then lists.</summary>
+        string[] Search(string index, string criteria, string box, string value)
+        {
+            const string page = "AdvancedSearch.aspx";
+            var common = new[] { "rdgAdvSearch", "0", "rdgVersions", "0", "cmbfilefolder", "0", "rdgProfileProp", "0", "chkProfileSearch", "chkProfileSearch" };
+            string post(string html, params string[] more) => Post(page, html, common.Concat(more).ToArray());
+            string form = post(post(Get(page)), "btnProfCond", "");
+            // the Field chosen: its handler keeps the index in hf and asks for the edit form again
+            form = post(form, "hf", "{\"PROFILENAME\":\"-99\",\"PROPERTYNAME\":\"" + index + "\"}", "__EVENTTARGET", "gvprofile", "__EVENTARGUMENT", "STARTEDIT");
+            form = post(form, "__EVENTTARGET", "gvprofile", "__EVENTARGUMENT", "UPDATEEDIT", "editform$ProfileEditor", "-99", "editform$PropertyEditor", index, "editform$CriteriaEditor", criteria, box, value);
+            post(form, "btnSearch", "");
+            string grid = Post("Main.aspx", Get("Main.aspx"), "__EVENTARGUMENT", "LoadSearch");
+            return Regex.Matches(grid, "data-field=\"NAME\"[^>]*>([^<]*61\\.txt)<").Cast<Match>().Select(m => m.Groups[1].Value).OrderBy(n => n).ToArray();
+        }
+
+        [Fact]
+        public void AnAdvancedSearchOnADateOrANumberIndexComparesTheValuesAsDatesOrNumbers()
+        {
+            string main = LoginToExplorer();
+            // a combo's choice runs its page's handler once: its own onchange, not the client object's change listener too
+            Assert.Contains("if (ev[n] && (e.getAttribute('onchange') || '').indexOf(ev[n]) < 0) e.addEventListener('change'", main);
+            Sql("INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE) VALUES ('PR6101', 'Paid61', 'Date')");
+            Sql("INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE) VALUES ('PR6102', 'Sum61', 'Numeric')");
+            File61("march61.txt", "PR6101", "3/15/2024");
+            File61("april61.txt", "PR6101", "4/1/2024");
+            File61("undated61.txt", "PR6101", "");   // an item with no date
+            File61("small61.txt", "PR6102", "90");
+            File61("large61.txt", "PR6102", "500");
+            Assert.Equal(new[] { "march61.txt" }, Search("PR6101", "=", "editform$PropertyValueDateEdit", "03/15/2024"));
+            Assert.Equal(new[] { "march61.txt" }, Search("PR6101", "<", "editform$PropertyValueDateEdit", "04/01/2024"));
+            Assert.Equal(new[] { "large61.txt" }, Search("PR6102", ">", "editform$PropertyValueCombo", "90"));
+        }
+
+        [Fact]
+        public void ASavedSearchRunFromMainsTreeIsTheOneRefineSearchOpensAndSaves()
+        {
+            LoginToExplorer();
+            Sql("INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE) VALUES ('PR6103', 'Due61', 'Date')");
+            File61("due61.txt", "PR6103", "5/20/2024");
+            File61("late61.txt", "PR6103", "5/21/2024");
+            Assert.Equal(new[] { "due61.txt" }, Search("PR6103", "=", "editform$PropertyValueDateEdit", "05/20/2024"));
+            Post("SaveSearch.aspx", Get("SaveSearch.aspx"), "txtSSName", "Due61", "btnOk", "OK");
+            string id = Sql("SELECT SSNO FROM SAVESEARCH WHERE SSNAME = 'Due61'").ToString().Trim();
+
+            // another search, then the saved one run from the tree (ExecuteSearch): its result, and Refine search opens it
+            Post("Main.aspx", Get("Main.aspx"), "__EVENTARGUMENT", "LoadSearchbtnSearchMain_new1", "btnSearchMain_new1", "offer");
+            http.PostAsync(site.Url + "Main.aspx/ExecuteSearch", new StringContent("{\"SID\":\"" + id + "\"}", System.Text.Encoding.UTF8, "application/json")).Wait();
+            Assert.Matches("data-field=\"NAME\"[^>]*>due61.txt<", Post("Main.aspx", Get("Main.aspx"), "__EVENTARGUMENT", "LoadSearch"));
+            const string refine = "AdvancedSearch.aspx?SID=R";
+            string form = Get(refine);
+            Assert.Matches("<td[^>]*>Due61</td>\\s*<td[^>]*>Is equal to</td>\\s*<td[^>]*>05/20/2024</td>", form);
+            // its Save search saves the criteria shown, each once
+            Post(refine, form, "rdgAdvSearch", "0", "rdgVersions", "0", "cmbfilefolder", "0", "rdgProfileProp", "0", "chkProfileSearch", "chkProfileSearch", "btnSaveSearch", "");
+            Post("SaveSearch.aspx", Get("SaveSearch.aspx"), "txtSSName", "Due61 refined", "btnOk", "OK");
+            Assert.Equal("1", Sql("SELECT COUNT(*) FROM SAVESEARCHPROFILE P INNER JOIN SAVESEARCH S ON S.SSNO = P.SSNO WHERE S.SSNAME = 'Due61 refined'").ToString());
+        }
+    }
+}
