@@ -419,7 +419,8 @@ namespace DevExpress.Web
                     if (d != null) HtmlDataCellPrepared?.Invoke(this, new ASPxGridViewTableDataCellEventArgs(cell, d, i, key, v) { Grid = this });
                 }
                 tr.Attributes["data-key"] = Convert.ToString(key);
-                tr.Attributes["onclick"] = Page == null ? "" : Page.ClientScript.GetPostBackEventReference(this, "SELECT|" + i);
+                // a click on a box, list, link, label or button in the row is that control's, not the row's selection
+                tr.Attributes["onclick"] = Page == null ? "" : "if (!event.target.closest('input,select,textarea,a,label,button')) " + Page.ClientScript.GetPostBackEventReference(this, "SELECT|" + i);
                 if (Selection.IsRowSelected(i) || FocusedRowIndex == i) tr.CssClass = "dxgvFocusedRow";
                 HtmlRowCreated?.Invoke(this, new ASPxGridViewTableRowEventArgs(tr, i, GridViewRowType.Data, key) { Grid = this });
                 HtmlRowPrepared?.Invoke(this, new ASPxGridViewTableRowEventArgs(tr, i, GridViewRowType.Data, key) { Grid = this });

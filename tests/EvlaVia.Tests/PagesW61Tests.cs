@@ -77,5 +77,23 @@ namespace EvlaVia.Tests
             Post("SaveSearch.aspx", Get("SaveSearch.aspx"), "txtSSName", "Due61 refined", "btnOk", "OK");
             Assert.Equal("1", Sql("SELECT COUNT(*) FROM SAVESEARCHPROFILE P INNER JOIN SAVESEARCH S ON S.SSNO = P.SSNO WHERE S.SSNAME = 'Due61 refined'").ToString());
         }
+
+        [Fact]
+        public void AVersionNoteTypedInTheItemsAlreadyThereWindowIsStoredWithTheNewVersion()
+        {
+            LoginToExplorer();
+            const string url = "ImportFileEx.aspx?FDID=FD00000001";
+            void import(string text) => Post(url, Post(url, Get(url), "__EVENTARGUMENT", "AttachFiles##" + Upload("FileUpload.ashx", "minutes61.txt", text)), "__EVENTARGUMENT", "ValidateProfileProperties");
+            import("first minutes");
+            import("second minutes");
+            const string list = "unprocessedlist.aspx?DEST=FD00000001&OPERATION=UPLOAD";
+            string window = Get(list);
+            // a click into the row's note box is the box's: the row posts its selection only for a click outside its controls
+            Assert.Matches("<tr data-key=\"[^\"]*\" onclick=\"if \\(!event.target.closest\\(&#39;input,select,textarea,a,label,button&#39;\\)\\) __doPostBack", window);
+            string field(string name) => Regex.Match(window, "name=\"([^\"]*" + name + ")\"").Groups[1].Value;
+            Post(list, window, "__EVENTARGUMENT", "Performoverwrite", field("chkTick"), field("chkTick"), field("rdVersionTick"), "0", field("txtVerNotes"), "Typed note");
+            Assert.Equal("Typed note", Sql("SELECT VERSIONNOTE FROM CONTAINER WHERE FILENAME = 'minutes61.txt'"));
+            Assert.Equal(2, System.Convert.ToInt32(Sql("SELECT VERSIONS FROM CONTAINER WHERE FILENAME = 'minutes61.txt'")));
+        }
     }
 }
