@@ -95,5 +95,24 @@ namespace EvlaVia.Tests
             Assert.Equal("Typed note", Sql("SELECT VERSIONNOTE FROM CONTAINER WHERE FILENAME = 'minutes61.txt'"));
             Assert.Equal(2, System.Convert.ToInt32(Sql("SELECT VERSIONS FROM CONTAINER WHERE FILENAME = 'minutes61.txt'")));
         }
+
+        [Fact]
+        public void AfterAStepsActionTheWorkflowGridIsFilledAgainWithTheNewStep()
+        {
+            // the step's page, its action taken, asks the explorer for update_cabinet, which fills the focused node's grid
+            // again (FillGrid## for a workflow list: the instance with its new step)
+            Assert.Contains("function update_cabinet() { HideGeneralWindow(); TreeMain_FocusedNodeChanged(); }", Get("js/MainMenus.js"));
+            LoginToExplorer();
+            string id = Upload("UploadFile.aspx?FolderID=FD00000001", "order61.txt", "order");
+            Sql("INSERT INTO WFMASTER (WFID, WFNAME, WFDESC, CREATEDBY, INITIATORS, MANAGERS, WATCHERS, ISVALID) VALUES ('WF00006101', 'Order 61', 'Order', 'UR0001', 'GR0000', 'UR0001', '', 1)");
+            Sql("INSERT INTO WFSTEPS (STEPID, WFID, ORDERNO, STEPNAME, STEPINSTRUCTIONS, PARTICIPANTS, DUEBY, REFDOCIDS) VALUES ('SI00006101', 'WF00006101', 1, 'Check61', 'Check it', 'UR0001', 2, '')");
+            Sql("INSERT INTO WFSTEPS (STEPID, WFID, ORDERNO, STEPNAME, STEPINSTRUCTIONS, PARTICIPANTS, DUEBY, REFDOCIDS) VALUES ('SI00006102', 'WF00006101', 2, 'Ship61', 'Ship it', 'UR0001', 2, '')");
+            Sql("INSERT INTO WFSTEPTRANSITIONS (TRANSID, STEPID, ORDERNO, ACTIONNAME, COMPLETESWF, MOVESTOSTEP) VALUES ('TI00006101', 'SI00006101', 1, 'Checked', 0, 'SI00006102')");
+            string start = "WFInitiate.aspx?WFID=WF00006101&DOCID=" + id, form = Get(start);   // the due date as the form shows it
+            Post(start, form, "__EVENTARGUMENT", "COMMIT", "txtComments", "Check please", "dtDueDate", Regex.Match(Regex.Match(form, "<input[^>]*name=\"dtDueDate\"[^>]*>").Value, "value=\"([^\"]*)\"").Groups[1].Value);
+            string process = "WFProcess.aspx?WFID=" + Sql("SELECT INSTANCEID FROM WFINSTANCEMASTER WHERE WFID = 'WF00006101'") + "&TREETAG=WFLOWATM";
+            Assert.Contains("parent.update_cabinet();", Post(process, Get(process), "__EVENTARGUMENT", "COMMIT##TI00006101##", "txtComment", "Checked"));
+            Assert.Equal("SI00006102", Sql("SELECT CURRENTSTEP FROM WFINSTANCEMASTER WHERE WFID = 'WF00006101'"));
+        }
     }
 }

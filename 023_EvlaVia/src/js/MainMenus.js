@@ -152,7 +152,8 @@ document.addEventListener('DOMContentLoaded', function () {
 function HideGeneralWindow() { if (window.GeneralWindow && GeneralWindow.Hide) GeneralWindow.Hide(); if (window.GeneralWindowNoRefresh && GeneralWindowNoRefresh.Hide) GeneralWindowNoRefresh.Hide(); }
 function RefreshGrid() { HideGeneralWindow(); __doPostBack('', 'FillGrid_EXPLORERMODE##'); }
 function update_folder() { RefreshGrid(); }
-function update_cabinet() { HideGeneralWindow(); __doPostBack('', 'RefreshVirtualTree##'); }
+// (a cabinet made, a workflow started or a step done) the focused node's grid filled again, which draws the tree again
+function update_cabinet() { HideGeneralWindow(); TreeMain_FocusedNodeChanged(); }
 function Renam_Close(kind) { RefreshGrid(); }
 function RefreshOnProfileChange() { RefreshGrid(); }
 function closeOwnerShipForm() { RefreshGrid(); }
