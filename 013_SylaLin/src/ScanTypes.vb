@@ -857,7 +857,7 @@ Partial Public Class frmgdpict_scanner
     ''' </summary>
     Private Sub mrusim_filename_EditValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles mrusim_filename.EditValueChanged
         Dim docs As ArrayList = sylaLin.GetSelectedDocInfo()
-        If docs Is Nothing OrElse docs.Count = 0 OrElse mrusim_filename.Text.Trim = "" Then Exit Sub
+        If blnupdating OrElse docs Is Nothing OrElse docs.Count = 0 OrElse mrusim_filename.Text.Trim = "" Then Exit Sub
         Dim ofile As DVImageViewer.DVViewer.DocDetails = CType(docs(0), DVImageViewer.DVViewer.DocDetails)
         Dim name As String = GalbeRio.ModMain.RemoveUnreadablechrs(mrusim_filename.Text.Trim)
         Dim details() As DataRow = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & ofile.DocId & "'")
@@ -868,6 +868,45 @@ Partial Public Class frmgdpict_scanner
         End If
         dsscan.Tables("MASTER").Select("DOCID='" & ofile.DocId & "'")(0)("DOCNAME") = name
         sylaLin.UpdateDocumentName(ofile.DocId, name)
+    End Sub
+
+    ''' <summary>
+    ''' Another document focused in the viewer: the one left keeps what the filing panel holds (as after a paste), then
+    ''' the panel shows the focused one's index values, name, description and section. The panel's own change handlers
+    ''' stay out meanwhile (they write to the selected document, which a click on a page changes only afterwards).
+    ''' </summary>
+    Private Sub sylaLin_DocumentFocusChanged(ByVal prevdoc As DVImageViewer.DVViewer.DocDetails, ByVal curdoc As DVImageViewer.DVViewer.DocDetails) Handles sylaLin.DocumentFocusChanged
+        Dim scanProf As Boolean = blnscanProf
+        Try
+            Dim cur() As DataRow = dsscan.Tables("MASTER").Select("DOCID='" & curdoc.DocId & "'")
+            If cur.Length = 0 Then Exit Sub
+            blnscanProf = False
+            blnupdating = True
+            Dim left() As DataRow = If(prevdoc Is Nothing OrElse prevdoc.DocId = curdoc.DocId, New DataRow() {}, dsscan.Tables("MASTER").Select("DOCID='" & prevdoc.DocId & "'"))
+            If left.Length > 0 Then
+                Dim _filling As String = If(trvLocation.FocusedNode Is Nothing OrElse trvLocation.FocusedNode("PATH") = "DV", strfolderid, CStr(trvLocation.FocusedNode("PATH")))
+                If strfilling_manual Then
+                    PropProfSim.setFiledetailsprofiledata(prevdoc.DocId.ToString, left(0)("DOCNAME").ToString, _filling, section, GalbeRio.ModMain.RemoveUnreadablechrs(txtSimDesc.Text.Trim), "", ProfileProperty.ProfileProperty.OCRProf.Manual, strNotes, -1, "", getExtension, False, False, True)
+                Else
+                    PropProfSim.setFiledetailsprofiledata(prevdoc.DocId.ToString, left(0)("DOCNAME").ToString, _filling, "", strDesciption, "", ProfileProperty.ProfileProperty.OCRProf.Manual, strNotes, -1, "", getExtension, False, False, True)
+                End If
+                For Each rowFile As DataRow In PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & prevdoc.DocId & "'")
+                    If rowFile("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension) Then rowFile("NAME") = rowFile("NAME").ToString.Remove(rowFile("NAME").ToString.Length - getExtension.Length)
+                Next
+            End If
+            PropProfSim.getFileDetailsprofiledata(curdoc.DocId.ToString)
+            mrusim_filename.Text = cur(0)("DOCNAME").ToString
+            txtSimDesc.Text = GalbeRio.ModMain.RemoveUnreadablechrs(PropProfSim.Desc)
+            strNotes = GalbeRio.ModMain.RemoveUnreadablechrs(PropProfSim.Notes)
+            strDesciption = GalbeRio.ModMain.RemoveUnreadablechrs(PropProfSim.Desc)
+            section = PropProfSim.Sectionid
+            lkpSimSection.EditValue = section
+        Catch ex As Exception
+            GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
+        Finally
+            blnupdating = False
+            blnscanProf = scanProf
+        End Try
     End Sub
 
     Private Sub txtSimDesc_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles txtSimDesc.GotFocus

@@ -163,16 +163,36 @@ Public Class IndexCellEditorTests
         Dim values = Filed(Sub(f)
                                ClickCustomerCell(f)
                                TypeKeys("Globex")
-                               Dim gallery = C(Of DevExpress.XtraBars.Ribbon.GalleryControl)(C(Of Object)(f, "sylaLin"), "mainGallery")
-                               Dim doc2 = CInt(C(Of DataSet)(f, "dsscan").Tables("MASTER").Rows(1)("DOCID"))
-                               Dim at = Enumerable.Range(0, gallery.Client.Height \ 4).Select(Function(i) New Drawing.Point(40, i * 4)).First(
-                                   Function(p) gallery.CalcHitInfo(p).InGalleryItem AndAlso CType(gallery.CalcHitInfo(p).GalleryItem.Tag, DVImageViewer.DVViewer.PageDetails).DocId = doc2)
-                               For Each m As String In {"OnMouseDown", "OnMouseUp"}
-                                   GetType(Control).GetMethod(m, nf).Invoke(gallery.Client, {New MouseEventArgs(MouseButtons.Left, 1, at.X, at.Y, 0)})
-                               Next
-                               Wait(3)
+                               ClickDocument(f, 1)
                            End Sub)
         Assert.Contains("Globex", values)
+    End Sub
+
+    ' A click on a page of the index-th scanned document in the viewer.
+    Private Shared Sub ClickDocument(ByVal f As frmgdpict_scanner, ByVal index As Integer)
+        Dim gallery = C(Of DevExpress.XtraBars.Ribbon.GalleryControl)(C(Of Object)(f, "sylaLin"), "mainGallery")
+        Dim doc = CInt(C(Of DataSet)(f, "dsscan").Tables("MASTER").Rows(index)("DOCID"))
+        Dim at = Enumerable.Range(0, gallery.Client.Height \ 4).Select(Function(i) New Drawing.Point(40, i * 4)).First(
+            Function(p) gallery.CalcHitInfo(p).InGalleryItem AndAlso CType(gallery.CalcHitInfo(p).GalleryItem.Tag, DVImageViewer.DVViewer.PageDetails).DocId = doc)
+        For Each m As String In {"OnMouseDown", "OnMouseUp"}
+            GetType(Control).GetMethod(m, nf).Invoke(gallery.Client, {New MouseEventArgs(MouseButtons.Left, 1, at.X, at.Y, 0)})
+        Next
+        Wait(3)
+    End Sub
+
+    ' A value typed for each document, each document clicked before its value is typed, then the first one clicked
+    ' again: each is filed with its own value.
+    <Fact>
+    Public Sub EachDocumentIsFiledWithTheValueTypedForIt()
+        Dim values = Filed(Sub(f)
+                               ClickCustomerCell(f)
+                               TypeKeys("Globex")
+                               ClickDocument(f, 1)
+                               ClickCustomerCell(f)
+                               TypeKeys("Initech")
+                               ClickDocument(f, 0)
+                           End Sub)
+        Assert.Equal({"Globex", "Initech"}, values.OrderBy(Function(v) v).ToArray)
     End Sub
 
     ' A second index (Number), and a click into its cell (the mouse down on its value): the grid keeps the index names in

@@ -280,6 +280,8 @@ namespace DevExpress.XtraGrid.Views.Base
             {
                 d.DataSource = null; d.Columns.Clear();
                 foreach (GridColumn c in Columns) d.Columns.Add(c.MakeDgvColumn(l));
+                // a hidden column goes after the shown ones, as one hidden after the binding does
+                foreach (GridColumn c in Columns) if (!c.Visible) c.DgvColumn.DisplayIndex = d.Columns.Count - 1;
                 foreach (var c in Columns.Cast<GridColumn>().Where(c => c.Visible).OrderBy(c => c.VisibleIndex).Select((c, n) => new { c, n })) c.c.DgvColumn.DisplayIndex = c.n;
                 ApplyOptions(d);
                 d.DataSource = l;
