@@ -195,6 +195,29 @@ Public Class IndexCellEditorTests
         Assert.Equal({"Globex", "Initech"}, values.OrderBy(Function(v) v).ToArray)
     End Sub
 
+    ' A first batch imported, then a second one scanned: a value typed into its index cell and ended with Enter is filed.
+    <Fact>
+    Public Sub AValueTypedAfterAFirstImportIsFiled()
+        Dim values = Filed(Sub(f)
+                               C(Of DevExpress.XtraEditors.SimpleButton)(f, "btnSimImport").PerformClick()
+                               Wait(30)
+                               Dim dir As String = Environment.GetEnvironmentVariable("DVSB_SCANNER_DIR")
+                               For Each page As String In {"1", "2"}
+                                   File.Copy(Path.Combine(dir, page & ".png"), Path.Combine(dir, "next-" & page & ".png"))
+                               Next
+                               C(Of DevExpress.XtraEditors.SimpleButton)(f, "btnScan").PerformClick()
+                               Wait(40)
+                               ClickDocument(f, 1)
+                               ClickDocument(f, 0)
+                               ClickCustomerCell(f)
+                               TypeKeys("Umb")
+                               ClickCustomerCell(f)
+                               TypeKeys("rella")
+                               Press(Keys.Enter)
+                           End Sub)
+        Assert.Contains("Umbrella", values)
+    End Sub
+
     ' A second index (Number), and a click into its cell (the mouse down on its value): the grid keeps the index names in
     ' view (no sideways scroll).
     <Fact>

@@ -112,6 +112,8 @@ namespace DevExpress.XtraGrid.Views.Base
         internal virtual RepositoryItem EditorFor(int h, GridColumn c, bool forEditing) => c?.ColumnEdit;
         void ShowInplace(int h, GridColumn col, RepositoryItem item, Point? at)
         {
+            // the cell's editor is open already (an earlier show): it stays, with what is typed into it
+            if (editor != null && editRow == h && editCol == col) return;
             var d = Dgv; CloseInplace(true);
             var ed = item.CreateEditor(); editor = ed; editRow = h; editCol = col;
             ed.Bounds = d.GetCellDisplayRectangle(col.DgvColumn.Index, h, false);
@@ -301,7 +303,7 @@ namespace DevExpress.XtraGrid.Views.Base
         public bool PostEditor() { if (editor != null) { var ed = editor; if (!Equals(ed.EditValue, GetRowCellValue(editRow, editCol))) SetRowCellValue(editRow, editCol, ed.EditValue); } if (IsMain) return Dgv.EndEdit(); return true; }
         public void CloseEditor() { CloseInplace(true); if (IsMain) Dgv.EndEdit(); }
         public void HideEditor() { CloseInplace(false); if (IsMain) Dgv.CancelEdit(); }
-        public void ShowEditor() { if (IsMain) Dgv.BeginEdit(true); }
+        public void ShowEditor() { if (IsMain && !(editor != null && editRow == FocusedRowHandle && editCol == FocusedColumn)) Dgv.BeginEdit(true); }
         public bool UpdateCurrentRow() { PostEditor(); var o = GetRow(FocusedRowHandle) as IEditableObject; o?.EndEdit(); return true; }
         public void DeleteRow(int h) { var o = GetRow(h); if (o == null) return; if (o is DataRowView drv) drv.Delete(); else { list?.Remove(o); if (!(list is IBindingList)) RefreshData(); } }
         public void DeleteSelectedRows() { foreach (var o in GetSelectedRows().Select(GetRow).ToList()) { if (o is DataRowView drv) drv.Delete(); else list?.Remove(o); } }
