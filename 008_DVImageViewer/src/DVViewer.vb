@@ -799,6 +799,9 @@ Public Class DVViewer
             Dim doc As Int16
             Dim page As Int16
             Dim galitem As GalleryItemGroup
+            ' The focused page is an old item's too: it stays focused as its page's new item, or goes with its page (an
+            ' imported or deleted one).
+            Dim focusedPage As PageDetails = Nothing
             ' Sorting the master view and copying it with ToTable makes loop index i equal the
             ' group index. The doc variable relies on this for the Custom position. The sort stays
             ' on the DefaultView.
@@ -826,6 +829,7 @@ Public Class DVViewer
                 Dim pagecnt As Int16 = 0
                 For Each r As DataRow In chld
                     galitem.Items.Add(CreatePhotoGalleryItem(r.Item(ChildTablePKName), r.Item(MasterTablePKName), r.Item(PageOrderFieldName), r.Item(FileNameFieldName), galitem.Items.Count + 1))
+                    If GetFocusedPageInfo IsNot Nothing AndAlso GetFocusedPageInfo.PageId = r.Item(ChildTablePKName) Then focusedPage = galitem.Items(galitem.Items.Count - 1).Tag
                     If PageID = r.Item(ChildTablePKName) Then
                         page = pagecnt
                     End If
@@ -837,6 +841,7 @@ Public Class DVViewer
             ' The old item and groups are gone, so selection restarts from the DocPos rules below.
             selectedItem = Nothing
             selectedGroup.Clear()
+            GetFocusedPageInfo = focusedPage
 
             Select Case DocPos
                 Case SelectDocPosition.MoveFirst

@@ -199,14 +199,7 @@ Public Class IndexCellEditorTests
     <Fact>
     Public Sub AValueTypedAfterAFirstImportIsFiled()
         Dim values = Filed(Sub(f)
-                               C(Of DevExpress.XtraEditors.SimpleButton)(f, "btnSimImport").PerformClick()
-                               Wait(30)
-                               Dim dir As String = Environment.GetEnvironmentVariable("DVSB_SCANNER_DIR")
-                               For Each page As String In {"1", "2"}
-                                   File.Copy(Path.Combine(dir, page & ".png"), Path.Combine(dir, "next-" & page & ".png"))
-                               Next
-                               C(Of DevExpress.XtraEditors.SimpleButton)(f, "btnScan").PerformClick()
-                               Wait(40)
+                               ImportAndScanAgain(f)
                                ClickDocument(f, 1)
                                ClickDocument(f, 0)
                                ClickCustomerCell(f)
@@ -216,6 +209,49 @@ Public Class IndexCellEditorTests
                                Press(Keys.Enter)
                            End Sub)
         Assert.Contains("Umbrella", values)
+    End Sub
+
+    ' Import, then the same sheets put into the scanner again and scanned.
+    Private Shared Sub ImportAndScanAgain(ByVal f As frmgdpict_scanner)
+        C(Of DevExpress.XtraEditors.SimpleButton)(f, "btnSimImport").PerformClick()
+        Wait(30)
+        Dim dir As String = Environment.GetEnvironmentVariable("DVSB_SCANNER_DIR")
+        For Each page As String In {"1", "2"}
+            File.Copy(Path.Combine(dir, page & ".png"), Path.Combine(dir, "next-" & page & ".png"))
+        Next
+        C(Of DevExpress.XtraEditors.SimpleButton)(f, "btnScan").PerformClick()
+        Wait(40)
+    End Sub
+
+    ' A page of the first batch focused, the batch imported, a second one scanned, then in the scan-job dialog a new
+    ' ADR job's "Add a template": "The page shown" offers no page of the imported batch (none of the new one is focused).
+    <Fact>
+    Public Sub TheADRPageShownIsNoPageOfAnImportedBatch()
+        Dim offered As Boolean = True
+        Filed(Sub(f)
+                  Dim child = C(Of DataSet)(f, "dsscan").Tables("CHILD")
+                  C(Of DVImageViewer.DVViewer)(f, "sylaLin").SetPageFocus(CInt(child.Rows(1)("DOCID")), CInt(child.Rows(1)("PAGEID")))
+                  ImportAndScanAgain(f)
+                  Using b As New Boxes
+                      b.On(Of frmNewScanSettings)(Sub(d)
+                                                      C(Of Control)(d, "txtnName").Text = "A4 page shown"
+                                                      C(Of DevExpress.XtraEditors.SimpleButton)(d, "btnOk").PerformClick()
+                                                  End Sub)
+                      b.On(Of frmNewADR)(Sub(a)
+                                             offered = C(Of DevExpress.XtraEditors.SimpleButton)(a, "btnPageShown").Enabled
+                                             a.Close()
+                                         End Sub)
+                      b.On(Of frmScanJobs)(Sub(d)
+                                               C(Of DevExpress.XtraEditors.SimpleButton)(d, "btnaddjob").PerformClick()
+                                               C(Of DevExpress.XtraEditors.CheckEdit)(d, "chkfilesep").Checked = True
+                                               C(Of DevExpress.XtraEditors.RadioGroup)(d, "rdgFlSep").SelectedIndex = 3
+                                               GetType(Control).GetMethod("OnClick", nf).Invoke(C(Of Control)(d, "HlinkAdd").Controls(0), {EventArgs.Empty})
+                                               d.Close()
+                                           End Sub)
+                      C(Of DevExpress.XtraBars.BarButtonItem)(f, "tbtnScanSettings").PerformClick()
+                  End Using
+              End Sub)
+        Assert.False(offered)
     End Sub
 
     ' A second index (Number), and a click into its cell (the mouse down on its value): the grid keeps the index names in
