@@ -76,7 +76,8 @@ Public Class ProfileFilingTests
         Next
     End Sub
 
-    ' The index values typed and the first document named, then Import.
+    ' The index values typed for the document shown (the last one scanned), then the first document shown, named and
+    ' given the same values, then Import.
     Private Shared Sub FillAndImport(ByVal f As frmgdpict_scanner)
         Dim grid = C(Of DevExpress.XtraGrid.Views.Grid.GridView)(C(Of Object)(f, "PropProfSim"), "gvProfile")
         grid.SetRowCellValue(0, "PROPERTYVALUE", "Acme")
@@ -84,6 +85,8 @@ Public Class ProfileFilingTests
         Dim viewer = C(Of DVImageViewer.DVViewer)(f, "sylaLin")
         viewer.SetDocumentFocus(CInt(C(Of DataSet)(f, "dsscan").Tables("MASTER").Rows(0)("DOCID")))
         C(Of Control)(f, "mrusim_filename").Text = "INV-1"
+        grid.SetRowCellValue(0, "PROPERTYVALUE", "Acme")
+        grid.SetRowCellValue(1, "PROPERTYVALUE", "4004")
         C(Of DevExpress.XtraEditors.SimpleButton)(f, "btnSimImport").PerformClick()
         Wait(30)
     End Sub
