@@ -876,7 +876,7 @@ Partial Public Class frmgdpict_scanner
     ''' stay out meanwhile (they write to the selected document, which a click on a page changes only afterwards).
     ''' </summary>
     Private Sub sylaLin_DocumentFocusChanged(ByVal prevdoc As DVImageViewer.DVViewer.DocDetails, ByVal curdoc As DVImageViewer.DVViewer.DocDetails) Handles sylaLin.DocumentFocusChanged
-        Dim scanProf As Boolean = blnscanProf
+        Dim scanProf As Boolean = blnscanProf, updating As Boolean = blnupdating
         Try
             Dim cur() As DataRow = dsscan.Tables("MASTER").Select("DOCID='" & curdoc.DocId & "'")
             If cur.Length = 0 Then Exit Sub
@@ -904,7 +904,7 @@ Partial Public Class frmgdpict_scanner
         Catch ex As Exception
             GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
         Finally
-            blnupdating = False
+            blnupdating = updating
             blnscanProf = scanProf
         End Try
     End Sub
