@@ -107,7 +107,6 @@ Public Class DVImportTests
         SqlServerFixture.Scalar("INSERT INTO PROPERTIES (PROPERTYID,PROPERTYNAME,DATATYPE) VALUES ('PP0097','Due','Date')")
         SqlServerFixture.Scalar("INSERT INTO PROFILEPROPERTIES (PROFILEID,PROPERTYID,ORDERNO,SEQUENCE) VALUES ('PR0001','PP0097',2,2)")
         Dim texts As List(Of String) = Nothing
-        GalbeRio.ModMain.show_error = True
         Try
             Using bx As New Boxes
                 bx.On(Of frmAddFileFolder)(Sub(f)
@@ -115,6 +114,8 @@ Public Class DVImportTests
                                                    bp.On(Pick("CB00000001\FD00000001", "Repository\Main\Invoices"))
                                                    Invoke(f, "cmdPath_ButtonClick", f.cmdPath, Nothing)
                                                End Using
+                                               ' the index grid's errors shown, as the program shows them
+                                               GalbeRio.ModMain.show_error = True
                                                Boxes.Find(Of LookUpEdit)(f, "lkpProfile").EditValue = "PR0001"
                                                ' the date typed and emptied again: its editor posts nothing
                                                f.PropProf.gvProfile.SetRowCellValue(f.PropProf.gvProfile.LocateByValue("PROPERTYID", "PP0097"), "PROPERTYVALUE", Nothing)
