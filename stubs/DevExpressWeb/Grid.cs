@@ -209,7 +209,7 @@ namespace DevExpress.Web
         /// <summary>A row selected because it came back focused (ClientApi.cs) follows the focus the page moves.</summary>
         public int FocusedRowIndex { get { return focusedRow; } set { if (focusSelected >= 0 && value != focusSelected && Selection.Count == 1 && Selection.IsRowSelected(focusSelected)) Selection.UnselectRow(focusSelected); focusSelected = -1; focusedRow = value; } }
         public int PageIndex { get; set; }
-        public int VisibleRowCount { get { if (rows.Count == 0) EnsureBound(); return rows.Count; } }
+        public int VisibleRowCount { get { if (rows.Count == 0) EnsureBound(); FollowSource(); return rows.Count; } }
         public bool AutoGenerateColumns { get; set; } = true;
         public int EditingRowVisibleIndex { get; private set; } = -1;
         public bool IsEditing { get { return EditingRowVisibleIndex >= 0; } }
@@ -251,13 +251,14 @@ namespace DevExpress.Web
 
         public override void DataBind()
         {
-            rows.Clear();   // the old rows go first: the page's DataBinding handler may sort (SortBy) the new ones
+            rows.Clear(); bound = null;   // the old rows go first: the page's DataBinding handler may sort (SortBy) the new ones
             OnDataBinding(EventArgs.Empty);
             IEnumerable src = (IEnumerable)SourceView() ?? DataSource as IEnumerable;
             if (src is DataView view && !string.IsNullOrEmpty(FilterExpression))
             {
                 try { view = new DataView(view.Table, FilterExpression, view.Sort, view.RowStateFilter); src = view; } catch (Exception) { }
             }
+            bound = src as DataView;
             if (src != null) foreach (object o in src) rows.Add(o);
             Selection.rows.RemoveWhere(i => i >= rows.Count);   // a selected row the new data no longer has is dropped
             AutoColumns();
@@ -265,6 +266,12 @@ namespace DevExpress.Web
             CreateTemplates();
             DataBound?.Invoke(this, EventArgs.Empty);
         }
+
+        // a grid bound to a table's view follows the rows added to or taken from it after the binding, as the real grid
+        // listens to the view's changes: its rows are read again (sorted as DataBind sorts them) where their count differs,
+        // and its cell templates made again (its edit form, made when it is shown, is left to the page's template then)
+        DataView bound;
+        void FollowSource() { if (bound != null && bound.Count != rows.Count) { rows.Clear(); foreach (object o in bound) rows.Add(o); SortRows(); if (Columns.Any(c => c.DataItemTemplate != null)) CreateTemplates(); } }
 
         // the view a table source is read through: a DataView, a DataTable's, a DataSet's first table's
         DataView SourceView() => DataSource as DataView ?? (DataSource as DataTable)?.DefaultView ?? ((DataSource as DataSet)?.Tables.Count > 0 ? ((DataSet)DataSource).Tables[0].DefaultView : null);
@@ -344,6 +351,7 @@ namespace DevExpress.Web
         public object GetRowValues(int visibleIndex, params string[] fieldNames)
         {
             if (rows.Count == 0) EnsureBound();
+            FollowSource();
             if (visibleIndex < 0 || visibleIndex >= rows.Count) return null;
             if (fieldNames.Length == 1 && !fieldNames[0].Contains(";")) return Field(rows[visibleIndex], fieldNames[0]);
             var names = fieldNames.Length == 1 ? fieldNames[0].Split(';') : fieldNames;
@@ -384,6 +392,7 @@ namespace DevExpress.Web
 
         protected override void RenderContents(HtmlTextWriter writer)
         {
+            FollowSource();
             // a column's template given after DataBind (RelationForm's icon column) is made for its cells, as DevExpress does
             if (rows.Count > 0 && Columns.Any(c => c.DataItemTemplate != null && !cells.ContainsKey("0|" + c.Index))) CreateTemplates();
             var table = new Table { CssClass = "dxgvTable" };

@@ -20,17 +20,24 @@ namespace EvlaVia.Tests
             return id;
         }
 
+        const string page = "AdvancedSearch.aspx";
+        string post(string html, params string[] more) => Post(page, html, new[] { "rdgAdvSearch", "0", "rdgVersions", "0", "cmbfilefolder", "0", "rdgProfileProp", "0", "chkProfileSearch", "chkProfileSearch" }.Concat(more).ToArray());
+
         /// <summary>Advanced search with one condition on INDEX (any profile) as its edit form posts it; the files of
         /// this class (*61.txt) Main then lists.</summary>
-        string[] Search(string index, string criteria, string box, string value)
+        string[] Search(string index, string criteria, string box, string value) => Found(Condition(post(Get(page)), index, criteria, box, value));
+
+        /// <summary>Add condition, and the row it opens saved with a condition on INDEX.</summary>
+        string Condition(string form, string index, string criteria, string box, string value)
         {
-            const string page = "AdvancedSearch.aspx";
-            var common = new[] { "rdgAdvSearch", "0", "rdgVersions", "0", "cmbfilefolder", "0", "rdgProfileProp", "0", "chkProfileSearch", "chkProfileSearch" };
-            string post(string html, params string[] more) => Post(page, html, common.Concat(more).ToArray());
-            string form = post(post(Get(page)), "btnProfCond", "");
+            form = post(form, "btnProfCond", "");
             // the Field chosen: its handler keeps the index in hf and asks for the edit form again
             form = post(form, "hf", "{\"PROFILENAME\":\"-99\",\"PROPERTYNAME\":\"" + index + "\"}", "__EVENTTARGET", "gvprofile", "__EVENTARGUMENT", "STARTEDIT");
-            form = post(form, "__EVENTTARGET", "gvprofile", "__EVENTARGUMENT", "UPDATEEDIT", "editform$ProfileEditor", "-99", "editform$PropertyEditor", index, "editform$CriteriaEditor", criteria, box, value);
+            return post(form, "__EVENTTARGET", "gvprofile", "__EVENTARGUMENT", "UPDATEEDIT", "editform$ProfileEditor", "-99", "editform$PropertyEditor", index, "editform$CriteriaEditor", criteria, box, value);
+        }
+
+        string[] Found(string form)
+        {
             post(form, "btnSearch", "");
             string grid = Post("Main.aspx", Get("Main.aspx"), "__EVENTARGUMENT", "LoadSearch");
             return Regex.Matches(grid, "data-field=\"NAME\"[^>]*>([^<]*61\\.txt)<").Cast<Match>().Select(m => m.Groups[1].Value).OrderBy(n => n).ToArray();
@@ -52,6 +59,19 @@ namespace EvlaVia.Tests
             Assert.Equal(new[] { "march61.txt" }, Search("PR6101", "=", "editform$PropertyValueDateEdit", "03/15/2024"));
             Assert.Equal(new[] { "march61.txt" }, Search("PR6101", "<", "editform$PropertyValueDateEdit", "04/01/2024"));
             Assert.Equal(new[] { "large61.txt" }, Search("PR6102", ">", "editform$PropertyValueCombo", "90"));
+        }
+
+        [Fact]
+        public void ASecondAddConditionOpensANewRowAndTheSearchMeetsBothConditions()
+        {
+            LoginToExplorer();
+            Sql("INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE) VALUES ('PR6111', 'Sent61', 'Date')");
+            Sql("INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE) VALUES ('PR6112', 'Total61', 'Numeric')");
+            foreach (var f in new[] { new[] { "both61.txt", "6/3/2024", "500" }, new[] { "cheap61.txt", "6/3/2024", "90" }, new[] { "later61.txt", "6/4/2024", "500" } })
+                Sql("INSERT INTO FILEPROPERTIES (FILEID, PROPERTYID, PROPERTYVALUE) VALUES ('" + File61(f[0], "PR6111", f[1]) + "', 'PR6112', '" + f[2] + "')");
+            // the second Add condition opens the row it adds (the grid follows its table), not the first one again
+            string form = Condition(Condition(post(Get(page)), "PR6111", "=", "editform$PropertyValueDateEdit", "06/03/2024"), "PR6112", ">", "editform$PropertyValueCombo", "90");
+            Assert.Equal(new[] { "both61.txt" }, Found(form));
         }
 
         [Fact]
