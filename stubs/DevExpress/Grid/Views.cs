@@ -110,10 +110,11 @@ namespace DevExpress.XtraGrid.Views.Base
         public DevExpress.XtraEditors.BaseEdit ActiveEditor => editor;
         DevExpress.XtraEditors.BaseEdit editor; int editRow; GridColumn editCol; bool closing; Point? click;
         internal virtual RepositoryItem EditorFor(int h, GridColumn c, bool forEditing) => c?.ColumnEdit;
+        bool EditorOpenAt(int h, GridColumn col) => editor != null && editRow == h && editCol == col;
         void ShowInplace(int h, GridColumn col, RepositoryItem item, Point? at)
         {
             // the cell's editor is open already (an earlier show): it stays, with what is typed into it
-            if (editor != null && editRow == h && editCol == col) return;
+            if (EditorOpenAt(h, col)) return;
             var d = Dgv; CloseInplace(true);
             var ed = item.CreateEditor(); editor = ed; editRow = h; editCol = col;
             ed.Bounds = d.GetCellDisplayRectangle(col.DgvColumn.Index, h, false);
@@ -304,7 +305,7 @@ namespace DevExpress.XtraGrid.Views.Base
         public bool PostEditor() { if (editor != null) { var ed = editor; if (!Equals(ed.EditValue, GetRowCellValue(editRow, editCol))) SetRowCellValue(editRow, editCol, ed.EditValue); } if (IsMain) return Dgv.EndEdit(); return true; }
         public void CloseEditor() { CloseInplace(true); if (IsMain) Dgv.EndEdit(); }
         public void HideEditor() { CloseInplace(false); if (IsMain) Dgv.CancelEdit(); }
-        public void ShowEditor() { if (IsMain && !(editor != null && editRow == FocusedRowHandle && editCol == FocusedColumn)) Dgv.BeginEdit(true); }
+        public void ShowEditor() { if (IsMain && !EditorOpenAt(FocusedRowHandle, FocusedColumn)) Dgv.BeginEdit(true); }
         public bool UpdateCurrentRow() { PostEditor(); var o = GetRow(FocusedRowHandle) as IEditableObject; o?.EndEdit(); return true; }
         public void DeleteRow(int h) { var o = GetRow(h); if (o == null) return; if (o is DataRowView drv) drv.Delete(); else { list?.Remove(o); if (!(list is IBindingList)) RefreshData(); } }
         public void DeleteSelectedRows() { foreach (var o in GetSelectedRows().Select(GetRow).ToList()) { if (o is DataRowView drv) drv.Delete(); else list?.Remove(o); } }
