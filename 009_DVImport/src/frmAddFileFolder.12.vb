@@ -47,6 +47,30 @@ Partial Public Class frmAddFileFolder
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Another file focused: the file left keeps what the panel holds, as Import stores the focused file, then the
+    ''' panel shows the focused file's own name, description, notes and index values, as Apply loads them.
+    ''' </summary>
+    Private Sub trvAdd_FocusedNodeChanged(sender As Object, e As FocusedNodeChangedEventArgs) Handles trvAdd.FocusedNodeChanged
+        Try
+            If PropProf.ProfileId = "" Then Exit Sub
+            If e.OldNode IsNot Nothing Then PropProf.setFiledetailsprofiledata(e.OldNode("PATH").ToString, txtfilename.Text.Trim, "", lkupSection.EditValue, txtDesc.Text.Trim, "", ProfileProperty.ProfileProperty.OCRProf.Preserve, txtNotes.Text.Trim, cmbIcon.Value, lkupWF.EditValue, "", False, False, True)
+            If e.Node Is Nothing Then Exit Sub
+            blnDoNotFireProfileChng = True
+            PropProf.getFileDetailsprofiledata(e.Node("PATH").ToString)
+            blnDoNotFireProfileChng = False
+            lkupWF.EditValue = PropProf.WFID
+            cmbIcon.Value = CInt(PropProf.FlagID)
+            txtfilename.Text = PropProf.FileName
+            txtDesc.Text = PropProf.Desc
+            txtNotes.Text = PropProf.Notes
+            lkupSection.EditValue = PropProf.Sectionid
+        Catch ex As Exception
+            WriteLog(ex.ToString())
+            If show_error Then MsgBox(ex.ToString)
+        End Try
+    End Sub
+
     Private Sub popRename_ItemClick(sender As Object, e As ItemClickEventArgs) Handles popRename.ItemClick
         Try
             trvAdd.FocusedColumn = trvAdd.Columns(0)

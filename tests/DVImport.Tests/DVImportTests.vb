@@ -134,6 +134,33 @@ Public Class DVImportTests
         SqlServerFixture.Scalar("DELETE FROM CONTAINER")
     End Sub
 
+    ' Two files, each clicked and given its own title and index value, are filed under their own names with their values.
+    <Fact>
+    Public Sub TwoFilesAreFiledWithTheTitleAndValueEachWasGiven()
+        Dim a As String = NewFile("AddendumC.txt", "C"), b As String = NewFile("AddendumD.txt", "D")
+        ' the index values of files filed before (their ids come again)
+        SqlServerFixture.Scalar("DELETE FROM FILEPROPERTIES")
+        Using bx As New Boxes
+            bx.On(Of frmAddFileFolder)(Sub(f)
+                                           Using bp As New Boxes
+                                               bp.On(Pick("CB00000001\FD00000001", "Repository\Main\Invoices"))
+                                               Invoke(f, "cmdPath_ButtonClick", f.cmdPath, Nothing)
+                                           End Using
+                                           Boxes.Find(Of LookUpEdit)(f, "lkpProfile").EditValue = "PR0001"
+                                           For Each t As String() In {({a, "Alpha.txt", "C-1"}), ({b, "Beta.txt", "D-1"})}
+                                               f.trvAdd.FocusedNode = f.trvAdd.FindNodeByFieldValue("PATH", t(0))
+                                               Boxes.Find(Of TextEdit)(f, "txtfilename").Text = t(1)
+                                               f.PropProf.gvProfile.SetRowCellValue(f.PropProf.gvProfile.LocateByValue("PROPERTYID", "PP0001"), "PROPERTYVALUE", t(2))
+                                           Next
+                                           f.cmdImport.PerformClick()
+                                       End Sub)
+            Call New clsIPC().MessageParse("SENDTODVSB?" & a & "?" & b)
+        End Using
+        Assert.Equal({"Alpha.txt", "Beta.txt"}, Files("FD00000001"))
+        Assert.Equal({"C-1", "D-1"}, Files("FD00000001").Select(Function(n) CStr(SqlServerFixture.Scalar("SELECT P.PROPERTYVALUE FROM FILEPROPERTIES P INNER JOIN CONTAINER C ON C.FILEID=P.FILEID WHERE C.FILENAME=@p0 AND P.PROPERTYID='PP0001'", n))).ToArray)
+        SqlServerFixture.Scalar("DELETE FROM CONTAINER")
+    End Sub
+
     ' A folder tree: its folders are made under the destination and each file goes into its own folder.
     <Fact>
     Public Sub AFolderTreeIsFiledWithItsFolders()
