@@ -577,13 +577,15 @@ BEGIN
     RETURN (SELECT USERNAME FROM USERMASTER WHERE USERID = @UID)
 END
 GO
--- 023 EvlaVia (WFInitiate, the REST API's transitions): a step's due date, its days (WFSTEPS.DUEBY) after ('+') or
--- before ('-') a date. The step's time of day (DUETIME) is taken as given: the date keeps its own time.
+-- 023 EvlaVia (WFInitiate, the REST API's transitions): a step's due date, its days (WFSTEPS.DUEBY) and its hours and
+-- minutes (DUETIME, the step editor's 'HH:mm') after ('+') or before ('-') a date.
 CREATE FUNCTION DBO.ADDDUEDAYS (@FROMDATE DATETIME, @DAYS INT, @DUETIME NVARCHAR(MAX), @SIGN CHAR(1))
 RETURNS DATETIME
 AS
 BEGIN
-    RETURN DATEADD(DAY, CASE WHEN @SIGN = '-' THEN -ISNULL(@DAYS, 0) ELSE ISNULL(@DAYS, 0) END, @FROMDATE)
+    DECLARE @MINUTES INT
+    SET @MINUTES = ISNULL(@DAYS, 0) * 1440 + ISNULL(DATEPART(HOUR, NULLIF(@DUETIME, '')) * 60 + DATEPART(MINUTE, NULLIF(@DUETIME, '')), 0)
+    RETURN DATEADD(MINUTE, CASE WHEN @SIGN = '-' THEN -@MINUTES ELSE @MINUTES END, @FROMDATE)
 END
 GO
 -- 023 EvlaVia (WFProcess): the names of the users whose ids stand one after another, @LEN characters each, in @IDS

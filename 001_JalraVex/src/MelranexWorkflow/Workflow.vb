@@ -503,7 +503,7 @@ Namespace MelranexWorkflow
                         "I", InstanceID, "W", WFID, "N", WFname_Log, "D", DocIDs, "DN", DocNames_Log, "M", Managers, "WA", Watchers, "T", TriggerType, "B", TriggeredBy, "DT", InitiateDate, "C", Comments)
                 Dim objDetails As New WFinstanceDetails With {
                     .ProcessID = ProcessID, .InstanceID = InstanceID, .StepID = CurrentStep, .StepName_Log = objStep.STEPNAME,
-                    .StepInstructions_Log = objStep.STEPINSTRUCTIONS, .AssignedDate = Now, .DueDate = Now.AddDays(objStep.DUEBY),
+                    .StepInstructions_Log = objStep.STEPINSTRUCTIONS, .AssignedDate = Now, .DueDate = Now.AddDays(objStep.DUEBY).Add(TimeSpan.Parse(If(objStep.DUETIME = "", "00:00", objStep.DUETIME))),
                     .AssignType = WFAssignType.InitiateWF, .AssignedBy = TriggeredBy, .ParticipantList_Log = Participants, .NextParticipant = Participants}
                 SaveObject("WFINSTANCEDETAILS", "ProcessID", objDetails, GetType(IWFinstanceDetails), SaveMode.Insert)
                 LogProcess(objDetails)
@@ -674,7 +674,7 @@ Namespace MelranexWorkflow
                         .ProcessID = CInt(NextID("WFINSTANCEDETAILS", "PROCESSID", "", 1)), .PrevProcessID = ProcessID, .InstanceID = InstanceID,
                         .PrevStepID = CurrentStepID, .PrevStepName_Log = objStep.STEPNAME, .PrevStepInstructions_Log = objStep.STEPINSTRUCTIONS,
                         .StepID = objNext.STEPID, .StepName_Log = objNext.STEPNAME, .StepInstructions_Log = objNext.STEPINSTRUCTIONS,
-                        .TransID = TransID, .TranstionName_Log = objTrans.ACTIONNAME, .AssignedDate = Now, .DueDate = Now.AddDays(objNext.DUEBY),
+                        .TransID = TransID, .TranstionName_Log = objTrans.ACTIONNAME, .AssignedDate = Now, .DueDate = Now.AddDays(objNext.DUEBY).Add(TimeSpan.Parse(If(objNext.DUETIME = "", "00:00", objNext.DUETIME))),
                         .AssignType = AssignType, .AssignedBy = ActionBy, .ParticipantList_Log = NextParticipants, .NextParticipant = NextParticipants,
                         .Subject = objTrans.SUBJECT, .Message = objTrans.MESSAGE}
                     SaveObject("WFINSTANCEDETAILS", "ProcessID", objDetails, GetType(IWFinstanceDetails), SaveMode.Insert)
