@@ -106,7 +106,7 @@
   <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional" OnUnload="UpdatePanel1_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxButton ID="btnProfile" runat="server" Text="Profile" />
   <dx:ASPxButton ID="btnNotes" runat="server" Text="Notes" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ ShowNotesPanel(); }" /></dx:ASPxButton>
-  <dx:ASPxButton ID="btnTask" runat="server" Text="Tasks" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ var cell = document.querySelector('#GrdMain tr.dxgvFocusedRow td[data-field=PATH]'); window.open('Task_Show_RightPnl.aspx?FID=' + encodeURIComponent(cell ? cell.textContent.split('\\').pop() : ''), 'Tasks'); }" /></dx:ASPxButton>
+  <dx:ASPxButton ID="btnTask" runat="server" Text="Tasks" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ var cell = document.querySelector('#GrdMain tr.dxgvFocusedRow td[data-field=ID]'); window.open('Task_Show_RightPnl.aspx?FID=' + encodeURIComponent(cell ? cell.textContent : ''), 'Tasks'); }" /></dx:ASPxButton>
   <dx:ASPxButton ID="btnPreivew" runat="server" Text="Preview" />
   <asp:UpdatePanel ID="UpFooter" runat="server" UpdateMode="Conditional" OnUnload="UpFooter_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxLabel ID="stbarLic" runat="server" />

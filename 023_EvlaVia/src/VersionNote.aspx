@@ -8,6 +8,8 @@
 <script type="text/javascript">
   function HideProcessWindow() { }
   function CloseMain() { if (window.parent && window.parent !== window && window.parent.RefreshVersions) window.parent.RefreshVersions(); else if (window.opener) window.close(); }
+  // Cancel on a version's note (the versions window's WinVersionNotes)
+  function Win_Close() { if (parent.WinVersionNotes) parent.WinVersionNotes.Hide(); }
 </script></head>
 <body>
 <form id="form1" runat="server">

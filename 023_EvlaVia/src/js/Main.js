@@ -23,7 +23,7 @@ function GetFileData(id, name) {
 }
 document.addEventListener('click', function (e) {
   var row = e.target.closest ? e.target.closest('#GrdMain tr') : null, name = row && row.querySelector('td[data-field="NAME"]');
-  var path = row && row.querySelector('td[data-field="PATH"]'), id = path ? path.textContent.split('\\').pop() : '';
+  var cell = row && row.querySelector('td[data-field="ID"]'), id = cell ? cell.textContent : '';
   if (name && id.indexOf('FL') == 0) sessionStorage.setItem('preview', id + '||' + name.textContent + '||0');
 }, true);
 window.addEventListener('load', function () {
@@ -38,8 +38,8 @@ window.addEventListener('load', function () {
 // the right panel's Notes button: the notes of the document whose row is focused, else of the one last previewed
 // (DocNotes-RightPnl; its edit button opens DocumentNotes)
 function ShowNotesPanel() {
-  var path = document.querySelector('#GrdMain tr.dxgvFocusedRow td[data-field="PATH"]');
-  var id = path ? path.textContent.split('\\').pop() : (sessionStorage.getItem('asked') || '').split('||')[0];
+  var cell = document.querySelector('#GrdMain tr.dxgvFocusedRow td[data-field="ID"]');
+  var id = cell ? cell.textContent : (sessionStorage.getItem('asked') || '').split('||')[0];
   if (id) window.open('DocNotes-RightPnl.aspx?FID=' + encodeURIComponent(id), 'DocNotes', 'width=420,height=520');
 }
 // the tree's focused node: its key is the first of the path the tree posts (TreeMain_FK); the workflow lists

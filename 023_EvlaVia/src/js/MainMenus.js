@@ -5,7 +5,7 @@
 function mnuTreeID() { var k = document.getElementById('TreeMain_FK'); return k && k.value ? k.value.split('|')[0] : ''; }
 function mnuRow() { return document.querySelector('#GrdMain tr.dxgvFocusedRow'); }
 function mnuCell(field) { var r = mnuRow(), c = r && r.querySelector('td[data-field="' + field + '"]'); return c ? c.textContent : ''; }
-function mnuRowID() { return mnuCell('PATH').split('\\').pop(); }
+function mnuRowID() { return mnuCell('ID'); }
 // the grid's focused item, else the tree's folder (and whether it was picked in the grid: Rename reads it)
 function mnuItem() { var id = mnuRowID(); return id ? { id: id, name: mnuCell('NAME'), grid: true } : { id: mnuTreeID(), name: mnuTreeName(), grid: false }; }
 function mnuTreeName() { var a = document.querySelector('#TreeMain li.dxtlFocusedNode > a'); return a ? a.textContent : ''; }
@@ -150,7 +150,8 @@ document.addEventListener('DOMContentLoaded', function () {
 
 // What the pages call on the explorer around them
 function HideGeneralWindow() { if (window.GeneralWindow && GeneralWindow.Hide) GeneralWindow.Hide(); if (window.GeneralWindowNoRefresh && GeneralWindowNoRefresh.Hide) GeneralWindowNoRefresh.Hide(); }
-function RefreshGrid() { HideGeneralWindow(); __doPostBack('', 'FillGrid_EXPLORERMODE##'); }
+// the grid filled again as it shows: a search's results (Main's SearchRefresh, from the session), else the folder's list
+function RefreshGrid() { HideGeneralWindow(); if (document.getElementById('hdnAppMode').value == 'Search') GrdMain.PerformCallback('SearchRefresh'); else __doPostBack('', 'FillGrid_EXPLORERMODE##'); }
 function update_folder() { RefreshGrid(); }
 // (a cabinet made, a workflow started or a step done) the focused node's grid filled again, which draws the tree again
 function update_cabinet() { HideGeneralWindow(); TreeMain_FocusedNodeChanged(); }
@@ -184,7 +185,7 @@ function mnuWorkflowMenu(id, i, x, y) {
 window.addEventListener('load', function () {
   var at = JSON.parse(sessionStorage.getItem('wfMenuAt') || 'null'), row = at && window.GrdMain && GrdMain.rows()[at.i];
   sessionStorage.removeItem('wfMenuAt');
-  if (!row || (row.querySelector('td[data-field="PATH"]') || {}).textContent.split('\\').pop() != at.id) { sessionStorage.removeItem('wfMenuFor'); return; }
+  if (!row || (row.querySelector('td[data-field="ID"]') || {}).textContent != at.id) { sessionStorage.removeItem('wfMenuFor'); return; }
   sessionStorage.setItem('wfMenuFor', at.id); sessionStorage.setItem('wfMenuInst', window.callbackMain_result || '-1');
   row.querySelector('td').dispatchEvent(new MouseEvent('contextmenu', { bubbles: true, clientX: at.x, clientY: at.y }));
 });

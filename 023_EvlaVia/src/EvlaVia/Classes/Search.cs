@@ -135,6 +135,7 @@ namespace EvlaVia.Classes
                 dr["OWNERID"] = f("OWNERID");
                 dr["FOLDERHEADERID"] = f("PARENTID");
                 dr["FLAGICON"] = "-1.png";   // the search names no status flag: the grid's no-flag image (images/Flags)
+                dr["XICON"] = "0♠0♠False♠";   // as the explorer's rows (check-out state, document type, link, workflow instance): a check-out marks its state
                 if (id.StartsWith("FL"))
                 {
                     string ext = Path.GetExtension(name);
