@@ -333,8 +333,9 @@ Partial Public Class frmgdpict_scanner
         If dblBlnkPg <> -1 Then spnBlnkPg.Value = CDec(dblBlnkPg)
         blnsetflnm = False
         setFilename_afterscan(dr, mode)
-        ' a job that files by profile has its profile in the property panel, as the import and Clear all leave it
-        If Not CBool(strfilling_manual) Then PropProfSim.getProfilebased_filling(strfilling_profile, False, "")
+        ' a job that files by profile has its profile in the property panel, as the import and Clear all leave it (a panel
+        ' already on it keeps the values of the documents scanned)
+        If Not CBool(strfilling_manual) AndAlso strfilling_profile <> CStr(PropProfSim.lkpProfile.EditValue & "") Then PropProfSim.getProfilebased_filling(strfilling_profile, False, "")
     End Sub
 
     ''' <summary>After a rename in the filing tree: the renamed folder's parent (strName) is read again.</summary>
@@ -415,6 +416,9 @@ Partial Public Class frmgdpict_scanner
         If trvLocation.FocusedNode Is Nothing AndAlso trvLocation.Nodes.Count > 0 Then trvLocation.FocusedNode = trvLocation.Nodes(0)
         blnscanstart = True
         BatchScan()
+        ' the document the scan leaves selected is shown as after a click on it, with its name in the File name box
+        Dim sel As ArrayList = sylaLin.GetSelectedDocInfo
+        If sel IsNot Nothing AndAlso sel.Count > 0 Then sylaLin.SetDocumentFocus(CType(sel(0), DVImageViewer.DVViewer.DocDetails).DocId)
         blnscanstart = False
         enable_Disable_Import(0)
     End Sub

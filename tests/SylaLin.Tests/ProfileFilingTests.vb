@@ -105,6 +105,32 @@ Public Class ProfileFilingTests
         Assert.Equal({2, 4, 4}, {filed, rows, typed})
     End Sub
 
+    ' Each document given its own values, the second one shown; the scan-job dialog opened and closed on the same job:
+    ' the second document's values are still shown, and both documents are filed with their own.
+    <Fact>
+    Public Sub ClosingTheScanJobDialogKeepsEachDocumentsValues()
+        Dim shown As String = Nothing, typed As Integer
+        Run("UR0001", Sub(f)
+                          Dim grid = C(Of DevExpress.XtraGrid.Views.Grid.GridView)(C(Of Object)(f, "PropProfSim"), "gvProfile")
+                          Dim master = C(Of DataSet)(f, "dsscan").Tables("MASTER")
+                          For i As Integer = 0 To 1
+                              C(Of DVImageViewer.DVViewer)(f, "sylaLin").SetDocumentFocus(CInt(master.Rows(i)("DOCID")))
+                              grid.SetRowCellValue(0, "PROPERTYVALUE", "Acme " & i)
+                              grid.SetRowCellValue(1, "PROPERTYVALUE", "400" & i)
+                          Next
+                          Using b As New Boxes
+                              b.On(Of frmScanJobs)(Sub(d) d.Close())
+                              C(Of DevExpress.XtraBars.BarItem)(f, "tbtnScanSettings").PerformClick()
+                          End Using
+                          shown = grid.GetRowCellValue(0, "PROPERTYVALUE") & "|" & grid.GetRowCellValue(1, "PROPERTYVALUE")
+                          C(Of DevExpress.XtraEditors.SimpleButton)(f, "btnSimImport").PerformClick()
+                          Wait(30)
+                          typed = CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM FILEPROPERTIES WHERE FILEID IN (SELECT FILEID FROM CONTAINER WHERE FOLDERID='FD00000009') AND PROPERTYVALUE IN ('Acme 0','4000','Acme 1','4001')"))
+                      End Sub)
+        Assert.Equal("Acme 1|4001", shown)
+        Assert.Equal(4, typed)
+    End Sub
+
     ' A user without the right to add files there: the list of refused documents names both.
     <Fact>
     Public Sub AUsersRefusedDocumentsAreListed()

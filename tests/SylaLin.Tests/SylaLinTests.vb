@@ -231,6 +231,39 @@ Public Class SylaLinTests
         Assert.True(again)
     End Sub
 
+    ' A scan that gives one document shows it with the viewer's name in the File name box; Import files it at once.
+    <Fact>
+    Public Sub AOneDocumentScanIsImportedUnderTheViewersName()
+        ScannerFolder(1)
+        Dim shown As String = Nothing, left As Integer = -1, messages As List(Of String)
+        Using b As New Boxes
+            b.On(Of frmdialogscan)(Sub(d) CType(GetType(frmdialogscan).GetProperty("btnDoneScan", nf).GetValue(d), DevExpress.XtraEditors.SimpleButton).PerformClick())
+            b.On(Of frmgdpict_scanner)(Sub(f)
+                                           Dim c = Function(n As String) GetType(frmgdpict_scanner).GetProperty(n, nf).GetValue(f)
+                                           Dim tree = CType(c("trvLocation"), DevExpress.XtraTreeList.TreeList)
+                                           tree.FocusedNode = tree.Nodes(0).Nodes(0)
+                                           tree.Nodes(0).Nodes(0).Expanded = True
+                                           tree.FocusedNode = tree.Nodes(0).Nodes(0).Nodes(0)
+                                           Scan(f, 30)
+                                           Dim ds = CType(c("dsscan"), DataSet)
+                                           shown = CType(c("mrusim_filename"), Control).Text & "|" & CStr(ds.Tables("MASTER").Rows(0)("DOCNAME"))
+                                           CType(c("btnSimImport"), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                                           For i As Integer = 1 To 30
+                                               Application.DoEvents()
+                                               Threading.Thread.Sleep(100)
+                                           Next
+                                           left = ds.Tables("MASTER").Rows.Count
+                                           f.Close()
+                                       End Sub)
+            MainModule.Main()
+            messages = b.Texts
+        End Using
+        Environment.SetEnvironmentVariable("DVSB_SCANNER_DIR", Nothing)
+        Assert.Equal(shown.Split("|"c)(1), shown.Split("|"c)(0))
+        Assert.Empty(messages)
+        Assert.Equal(0, left)
+    End Sub
+
     ' The delete commands of the thumbnails: the page ticked goes from its document, then the document selected goes
     ' with its pages; the batch keeps the rest.
     <Fact>
