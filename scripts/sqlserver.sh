@@ -2,7 +2,8 @@
 # Starts the SQL Server stand-in (stubs/SqlServer) on 127.0.0.1, creates the database from 014's scripts the way
 # setup does and sets the registry values the programs read under Mono. Usage: scripts/sqlserver.sh [start|stop|instance]
 # ("instance": the stand-in alone, as an existing SQL Server instance with the empty database DVSB_DB that the Server
-# Manager's setup wizard fills; no tables, no registry values).
+# Manager's setup wizard fills; no tables, and of the registry values only the installer's registry table, as
+# examples/ServerSetup writes it).
 # Settings (environment): SQLSTANDIN_PORT (14333), SQLSTANDIN_DATA (~/.dvsb-sqlserver), DVSB_DB (DVSB),
 # DVSB_DOCS (~/DVSB Data), DVSB_SAPWD (standin), DVSB_ADMINPWD (admin: the administrator ADMIN's password), DVSB_BACKUP (~/DVSB Backup, the scheduled backup's folder).
 set -e
@@ -27,6 +28,9 @@ if ! listening; then
 fi
 if [ "$1" = "instance" ]; then
   csharp -r:System.Data.dll -e 'var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + System.Environment.GetEnvironmentVariable("SQLSTANDIN_PORT") + ";User ID=sa;Password=" + System.Environment.GetEnvironmentVariable("DVSB_SAPWD") + ";Encrypt=True;TrustServerCertificate=True"); c.Open(); var n = new System.Data.SqlClient.SqlCommand("IF DB_ID(@n) IS NULL EXEC(N'"'"'CREATE DATABASE '"'"' + QUOTENAME(@n))", c); n.Parameters.AddWithValue("@n", System.Environment.GetEnvironmentVariable("DVSB_DB")); n.ExecuteNonQuery();' >/dev/null
+  setup="$root/examples/ServerSetup/bin/Debug/net48/ServerSetup.exe"
+  [ -f "$setup" ] || dotnet build "$root/examples/ServerSetup/ServerSetup.vbproj" -v q -nologo
+  mono "$setup" registry "$root/014_ServerApplication/src/bin/Debug/net48"
   echo "SQL Server stand-in on 127.0.0.1,$SQLSTANDIN_PORT with the empty database $DVSB_DB (data in $data)"
   exit 0
 fi

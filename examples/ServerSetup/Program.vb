@@ -12,9 +12,10 @@ Imports Microsoft.Win32
 '              tools the class runs from its folder (regsvr32, RegAsm, InstallUtil: stubs/WindowsTools, which does
 '              nothing), then the class's Install with the install context (ALLUSERS, the assembly's path) and a new
 '              state dictionary, kept beside the program as the installer keeps it;
-'   uninstall  the class's Uninstall with that state dictionary.
+'   uninstall  the class's Uninstall with that state dictionary;
+'   registry   the registry table's values alone (as scripts/sqlserver.sh instance writes them before the first start).
 ' Message boxes and the uninstall dialog are the user's. Then the values under Software\Melranex\DVSB\Server are printed.
-' Usage: ServerSetup.exe install|uninstall FOLDER
+' Usage: ServerSetup.exe install|uninstall|registry FOLDER
 Module Program
     Private Const ServerKey As String = "Software\Melranex\DVSB\Server"
 
@@ -30,11 +31,12 @@ Module Program
         End If
         Dim exe As String = Path.Combine(folder, "dvSvrMgr.exe"), stateFile As String = Path.Combine(folder, "dvSvrMgr.InstallState")
         Dim state As New Hashtable
-        If args(0) = "install" Then
+        If args(0) <> "uninstall" Then
             Using key As RegistryKey = Registry.LocalMachine.CreateSubKey(ServerKey)
                 key.SetValue("version", AssemblyName.GetAssemblyName(exe).Version.ToString)
                 key.SetValue("LNCULTURE", "en-US")
             End Using
+            If args(0) = "registry" Then Return
             For Each tool As String In {"regsvr32.exe", "RegAsm.exe", "InstallUtil.exe"}
                 File.Copy(Path.Combine(Path.GetDirectoryName(Assembly.GetExecutingAssembly.Location), "WindowsTool.exe"), Path.Combine(folder, tool), True)
             Next
