@@ -16,6 +16,8 @@ foreach (var n in new[] { "SQLINSTANCENAME:SQLInstanceName", "DBNAME:DBName", "D
     key.SetValue(n.Split(':')[1], key.GetValue(n.Split(':')[0]));
 key.SetValue("shortcut", "DV@MW@RECENT@SEARCH@SAVESEARCH");   // the repository dialog's side bar: every entry it knows
 key.Close();
+// The user's Melranex folder (ApplicationData), which the installer makes: the client keeps its check-out and view lists there.
+System.IO.Directory.CreateDirectory(System.IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData), "Melranex"));
 System.Console.WriteLine("client settings set: SYSLG=UR0001 SQLINSTANCENAME=127.0.0.1," + port + " DBNAME=" + db);
 // The user's working folder (user setting DVPath, ending with a separator): the scanning station keeps its scanned
 // pages and ADR templates under it (<DVPath>Melranex/Scanner, <DVPath>Melranex/ADR).
