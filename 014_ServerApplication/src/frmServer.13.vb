@@ -607,7 +607,8 @@ Partial Public Class frmServer
     ''' <summary>
     ''' A tab's settings as it is opened: the Proxy Setting tab hosts ucProxySettings (built once),
     ''' the Others tab shows the stored options, User Connections the users logged in, Users the users, Profiles/Indexes
-    ''' the profiles and indexes, Services (once its grid is filled) the services' states.
+    ''' the profiles and indexes, Services (once its grid is filled) the services' states, and each other page that a
+    ''' tree node fills, as that node does (a parent node's page as its first child does).
     ''' </summary>
     Private Sub tcServer_SelectedPageChanged(sender As Object, e As DevExpress.XtraTab.TabPageChangedEventArgs) Handles tcServer.SelectedPageChanged
         Try
@@ -624,6 +625,37 @@ Partial Public Class frmServer
                 FillProperties()
             ElseIf e.Page Is tpService AndAlso gcServices.DataSource IsNot Nothing Then
                 service_status()
+            Else
+                Select Case CStr(e.Page.Tag)
+                    Case "OCR" : Display_OCR()
+                    Case "GROUPS" : FillGroups()
+                    Case "AD" : AdConfigUserControl1.ConnectionString = connectionString
+                    Case "WF", "ADVANCEDIMPORT" : FillWatchFolders(e.Page Is tpAdvancedImport)
+                    Case "AUDITTRAIL" : filluser()
+                    Case "LICENCE" : Licensekey("S")
+                    Case "REPOSITORY" : DefaultSetting()
+                    Case "EMAILALERT" : EmailSetup.EmailSetup_AlertModule.RefreshEmailAlertFlags() : EmailAlert1.LoadEmailAlertSettings()
+                    Case "EMAILSETUP" : EmailSetup.EmailSetup_AlertModule.RefreshEmailAlertFlags() : EmailSetup1.LoadEmailAlertSettings()
+                    Case "BR" : defaultSettingBackup()
+                    Case "FS" : FillDocTypes() : ShowFullTextStatus()
+                    Case "EX" : FillDataExport()
+                    Case "EXTERNALUSER" : FillExternalUsers()
+                    Case "EMAILCAPTURE" : FillEmailCapture()
+                    Case "AUTOEMAILSETUP" : FillEmailJobs()
+                    Case "EMAILLOGTAB" : FillEmailLog()
+                    Case "CONCURRENT" : FillConcurrentUsers()
+                    Case "DIGITALCERTIFICATE" : FillDigitalCertificate()
+                    Case "DIGITALCERT_CURRENT", "DIGITALCERT_EXPIRED" : FillCertificates(e.Page Is tpDigitalCert_Current)
+                    Case "USERLOG" : DvUserLog.FillConnectionLog()
+                    Case "EFORMS" : FillEForms()
+                    Case "USERDEFAULTS"
+                        If Not blnShowUserDefaults Then
+                            DvUserDefaults1.ControlUseAt = dvUserDefaults.dvUserDefaults.UseAt.Server
+                            DvUserDefaults1.ConnectionString = ConnectionString
+                            DvUserDefaults1.InitiateUserDefault()
+                            blnShowUserDefaults = True
+                        End If
+                End Select
             End If
         Catch ex As Exception
             WriteLogServer(ex.ToString)

@@ -5,7 +5,7 @@ Imports Microsoft.Win32
 Imports Server_Application
 
 ' The Server Manager's restore of a scheduled backup, a report's XML export, a list index edited again, the field
-' menu of File name mapping, the Users tab and the Profiles/Indexes tab, as the main window and its dialogs reach them.
+' menu of File name mapping, the Users, Profiles/Indexes and Repository tabs, as the main window and its dialogs reach them.
 <Collection("db")>
 Public Class RestoreExportIndexTests
     Private Const ServerKey As String = "Software\Melranex\DVSB\Server"
@@ -157,6 +157,20 @@ Public Class RestoreExportIndexTests
         Boxes.Find(Of DevExpress.XtraTab.XtraTabControl)(f, "tcServer").SelectedTabPage = Boxes.Find(Of DevExpress.XtraTab.XtraTabPage)(f, "tpProfile")
         Assert.Equal({"Invoices"}, Rows(View(f, "gdProfile"), "PROFILENAME"))
         Assert.Contains("Due date", Rows(View(f, "gdProperty"), "PROPERTYNAME"))
+        f.Dispose()
+    End Sub
+
+    ' 12. The Repository tab opened by its header shows the server, instance, database and version, as its tree node does.
+    <Fact>
+    Public Sub RepositoryTabShowsTheDatabaseWhenOpened()
+        M("sqlInstanceName") = "127.0.0.1\MELRANEX," & SqlServerFixture.Port
+        M("DBName") = "DVSB"
+        fx.SetRegistry(Registry.LocalMachine, ServerKey, "DocsLocation", "/tmp\DVSB Data")
+        Dim f As New frmServer
+        f.Show()
+        Boxes.Find(Of DevExpress.XtraTab.XtraTabControl)(f, "tcServer").SelectedTabPage = Boxes.Find(Of DevExpress.XtraTab.XtraTabPage)(f, "tpRepository")
+        Assert.Equal({"127.0.0.1", "MELRANEX," & SqlServerFixture.Port, "DVSB"}, {"lblDatabaseServer_summary", "lbldbInstaceName", "lblDatabase_summary"}.Select(Function(n) Boxes.Find(Of Control)(f, n).Text))
+        Assert.StartsWith("Microsoft SQL Server", Boxes.Find(Of Control)(f, "lblP12").Text)
         f.Dispose()
     End Sub
 End Class
