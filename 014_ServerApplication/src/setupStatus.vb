@@ -1403,7 +1403,7 @@ Public Class setupStatus
             sqlcmd9.CommandText = strinsert
             sqlcmd9.Connection = conn
             sqlcmd9.Parameters.Add("@ADRFILE", SqlDbType.VarBinary, data.Length).Value = data
-            Dim adrThumbParam As SqlParameter = sqlcmd9.Parameters.Add("@ADRTHUMBNAIL", SqlDbType.VarBinary, data.Length)
+            Dim adrThumbParam As SqlParameter = sqlcmd9.Parameters.Add("@ADRTHUMBNAIL", SqlDbType.VarBinary)
 
             Dim strCreateThumbnail As String = Application.StartupPath() & "\DefaultFiles\Sample_Invoice.tif"
             Dim iWidth As Integer = 170
