@@ -98,6 +98,29 @@ Public Class ArchivePolicyTests
         ctl.ParentForm.Dispose()
     End Sub
 
+    ' A double-click on a policy's row in the list (the grid control's own DoubleClick) opens it in the policy dialog.
+    <Fact>
+    Public Sub ADoubleClickOnAPolicyOpensIt()
+        Dim ctl As ctlArchive = Host()
+        Entry(ctl, "btnNew", Sub(f) Fill(f, "Receipts"))
+        Dim gd = Boxes.Find(Of DevExpress.XtraGrid.GridControl)(ctl, "gdArchive")
+        Dim d As DataGridView = gd.Controls.OfType(Of DataGridView).First
+        Dim r = d.GetCellDisplayRectangle(d.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.DataPropertyName = "POLICYNAME").Index, CType(gd.MainView, DevExpress.XtraGrid.Views.Grid.GridView).LocateByValue("POLICYNAME", "Receipts"), False)
+        Dim opened As String = Nothing
+        Using b As New Boxes
+            b.On(Of frmEntry)(Sub(f)
+                                  opened = Boxes.Find(Of TextEdit)(f, "txtPolicyName").Text
+                                  f.DialogResult = DialogResult.Cancel
+                              End Sub)
+            ' the table's events as a double-click raises them: the first press focuses the row, the second is the double-click
+            For Each m As String In {"OnMouseDown", "OnMouseUp", "OnMouseDown", "OnDoubleClick", "OnMouseUp"}
+                GetType(Control).GetMethod(m, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(d, {New MouseEventArgs(MouseButtons.Left, 2, r.X + 5, r.Y + 5, 0)})
+            Next
+        End Using
+        Assert.Equal("Receipts", opened)
+        ctl.ParentForm.Dispose()
+    End Sub
+
     <Fact>
     Public Sub RefusesADuplicateNameAnEmptyNameAndNoProfile()
         Dim ctl As ctlArchive = Host()

@@ -27,6 +27,9 @@ namespace DevExpress.XtraGrid
                 RowHeadersWidth = 24, AllowUserToResizeRows = false };
             Controls.Add(Dgv);
             Dgv.KeyDown += (s, e) => ProcessGridKey?.Invoke(this, e);
+            // a click, double-click, mouse button or focus on its table is the grid control's own too, as on the real control
+            Dgv.Click += (s, e) => OnClick(e); Dgv.DoubleClick += (s, e) => OnDoubleClick(e); Dgv.GotFocus += (s, e) => OnGotFocus(e);
+            Dgv.MouseDown += (s, e) => OnMouseDown(e); Dgv.MouseUp += (s, e) => OnMouseUp(e);
             ViewCollection = new ViewRepositoryCollection(this);
             LevelTree = new GridLevelNode { Grid = this };
         }
@@ -108,6 +111,13 @@ namespace DevExpress.XtraGrid
     {
         public GridDataGridView() { DoubleBuffered = true; }
         protected override void OnDataError(bool displayErrorDialogIfNoHandler, DataGridViewDataErrorEventArgs e) { e.ThrowException = false; }
+        // Enter in a cell's in-place editor comes here (the table moves a row down); the edit ends also where it cannot
+        protected override bool ProcessDialogKey(Keys keyData)
+        {
+            var done = base.ProcessDialogKey(keyData);
+            if (keyData == Keys.Enter && (Parent as GridControl)?.MainViewCore is ColumnView v) v.CloseOnEnter();
+            return done;
+        }
     }
 
     public class GridControlNavigator

@@ -68,13 +68,13 @@ namespace DevExpress.XtraGrid.Views.Base
         internal void OnDoubleClick(EventArgs e) => DoubleClick?.Invoke(this, e);
         internal virtual void Bind(IList list, bool populate = true) { }
         internal virtual void Detach() { }
-        internal bool hooked;
+        internal bool hooked, ownFocus;
         internal void Hook(DataGridView d)
         {
             if (hooked) return; hooked = true;
             d.Click += (s, e) => { if (grid?.MainView == this) Click?.Invoke(this, e); };
             d.DoubleClick += (s, e) => { if (grid?.MainView == this) DoubleClick?.Invoke(this, e); };
-            d.GotFocus += (s, e) => { if (grid?.MainView == this) GotFocus?.Invoke(this, e); };
+            d.GotFocus += (s, e) => { if (grid?.MainView == this && !ownFocus) GotFocus?.Invoke(this, e); };
             d.LostFocus += (s, e) => { if (grid?.MainView == this) LostFocus?.Invoke(this, e); };
             d.MouseDown += (s, e) => { if (grid?.MainView == this) MouseDown?.Invoke(this, e); };
             d.MouseUp += (s, e) => { if (grid?.MainView == this) MouseUp?.Invoke(this, e); };
@@ -147,6 +147,9 @@ namespace DevExpress.XtraGrid.Views.Base
             if (post && !Equals(ed.EditValue, GetRowCellValue(editRow, editCol))) SetRowCellValue(editRow, editCol, ed.EditValue);
             ed.Parent?.Controls.Remove(ed); ed.Dispose();
         }
+        // Enter ends the edit of the cell's in-place editor (where the table moves no row down: the last row); the focus the
+        // table takes back from it is no focus of the view's from another control
+        internal void CloseOnEnter() { if (editor == null) return; ownFocus = true; try { CloseInplace(true); Dgv.Focus(); } finally { ownFocus = false; } }
         internal DataGridView Dgv => GridControl?.Dgv;
         bool IsMain => GridControl != null && GridControl.MainViewCore == this;
         public GridColumn FocusedColumn
