@@ -269,8 +269,8 @@ namespace DevExpress.XtraEditors
                 if (!string.IsNullOrEmpty(eb.ToolTip)) Look.Tip(b, eb.ToolTip);
                 b.Spin = this is BaseSpinEdit;
                 // As in the real editor, a press on its button puts the focus into the editor, and it is back there when a
-                // dialog the press opened has closed (its LostFocus comes when the user moves on).
-                b.Click += (s, e) => { upperHalf = b.UpperHalf; if (box.CanFocus) box.Focus(); PerformClick(eb); if (box.CanFocus && !box.Focused) box.Focus(); };
+                // dialog the press opened has closed (its LostFocus comes when the user moves on); a popup it opened keeps the focus it took.
+                b.Click += (s, e) => { upperHalf = b.UpperHalf; if (box.CanFocus) box.Focus(); PerformClick(eb); if (box.CanFocus && !box.Focused && !(this is PopupBaseEdit p && p.IsPopupOpen && p.PopupWindow.ContainsFocus)) box.Focus(); };
                 buttons.Add(b); map[eb] = b; Controls.Add(b);
             }
             if (box.Visible) box.BringToFront();
@@ -907,6 +907,8 @@ namespace DevExpress.XtraEditors
             return c;
         }
         protected internal override object PopupResult() => Properties.RaiseQueryResultValue(this, EditValue);
+        // the popup control has the keyboard focus while it is open (its grid takes the keys), as on the real control
+        public override void ShowPopup() { base.ShowPopup(); if (IsPopupOpen && Properties.PopupControl?.SelectNextControl(null, true, true, true, false) == true) ((Form)PopupWindow).ActiveControl.Focus(); }
         public event QueryResultValueEventHandler QueryResultValue { add => Properties.QueryResultValue += value; remove => Properties.QueryResultValue -= value; }
     }
 
