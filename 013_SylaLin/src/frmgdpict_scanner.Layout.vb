@@ -908,6 +908,8 @@ Partial Class frmgdpict_scanner
         Me.PropProfSim.Height = 260
         ' file names and base locations are made from the index values (the mappings stay when a document's values are shown)
         Me.PropProfSim.DynamicFileName = True
+        ' the index values are typed in the panel (its edit columns are shown from the start, as after an Import, which sets it again)
+        Me.PropProfSim.AllowEdit = True
         ' the filing panel: the scan button and the job's options, the file's name, description and section, the
         ' folder tree, the profile and the import buttons
         Dim pnlFields As New Panel With {.Dock = DockStyle.Top, .Height = 248}
