@@ -33,11 +33,15 @@ Public Class DVImportTests
         Using b As New Boxes
             b.On(Pick(idPath, namePath))
             Invoke(f, "cmdPath_ButtonClick", f.cmdPath, Nothing)
+            PickBoxes.AddRange(b.Texts)
         End Using
         ' the profile picked in the profile picker
         Boxes.Find(Of LookUpEdit)(f, "lkpProfile").EditValue = "PR0001"
         f.cmdImport.PerformClick()
     End Sub
+
+    ' The boxes shown while the destination was picked (the pick's own watcher or the caller's may answer them)
+    Private Shared ReadOnly PickBoxes As New List(Of String)
 
     ' The repository dialog's choice of one place, idPath (namePath), as a user picks it: its folders opened in the list.
     Private Shared Function Pick(ByVal idPath As String, ByVal namePath As String) As Action(Of OpenVault.frmOpenvault)
@@ -189,11 +193,12 @@ Public Class DVImportTests
         MainModule.strUserId = "UR0002"
         MainModule.blnIsAdmin = False
         Dim texts As List(Of String) = Nothing
+        PickBoxes.Clear()
         Try
             Using bx As New Boxes
                 bx.On(Of frmAddFileFolder)(Sub(f) ImportInto(f, "CB00000001\FD00000001", "Repository\Main\Invoices"))
                 Call New clsIPC().MessageParse("SENDTODVSB?" & a)
-                texts = bx.Texts
+                texts = bx.Texts.Concat(PickBoxes).ToList
             End Using
         Finally
             Start()
