@@ -150,6 +150,15 @@ Friend NotInheritable Class Boxes
     Private ReadOnly handlers As New Dictionary(Of Type, Action(Of Form))
     Private ReadOnly seen As New HashSet(Of Form)
     Private ReadOnly t As New Timer With {.Interval = 30}
+    ' Mono answers an exception that escapes a window's event handler with Application.Exit, which disposes every form
+    ' and leaves the modal dialog under the one being driven waiting for ever: the run goes on, as in a host, and the
+    ' outermost Boxes fails the test with it.
+    Private Shared failure As Exception
+    Private Shared open As Integer
+
+    Shared Sub New()
+        AddHandler Application.ThreadException, Sub(s, e) failure = e.Exception
+    End Sub
 
     Public Sub New(Optional ByVal answer As DialogResult = DialogResult.OK)
         Me.New(Nothing, answer)
@@ -158,6 +167,7 @@ Friend NotInheritable Class Boxes
     Public Sub New(ByVal onDialog As Action(Of Form), Optional ByVal answer As DialogResult = DialogResult.OK)
         Me.answer = answer
         Me.onDialog = onDialog
+        open += 1
         AddHandler t.Tick, AddressOf Tick
         t.Start()
     End Sub
@@ -212,5 +222,10 @@ Friend NotInheritable Class Boxes
     Public Sub Dispose() Implements IDisposable.Dispose
         t.Stop()
         t.Dispose()
+        open -= 1
+        Dim x As Exception = failure
+        If open > 0 OrElse x Is Nothing Then Return
+        failure = Nothing
+        Throw New InvalidOperationException("A window's event handler failed: " & x.Message, x)
     End Sub
 End Class
