@@ -1002,8 +1002,20 @@ Partial Public Class frmServer
     End Sub
 
     Private Sub cmdEditUser_Click(sender As Object, e As EventArgs) Handles cmdEditUser.Click, gdUsers.DoubleClick
-        If gvUsers.FocusedRowHandle >= 0 Then OpenUser(CStr(gvUsers.GetFocusedRowCellValue("USERID")), 0)
+        If gvUsers.FocusedRowHandle >= 0 AndAlso OnRow(sender, e) Then OpenUser(CStr(gvUsers.GetFocusedRowCellValue("USERID")), 0)
     End Sub
+
+    ''' <summary>
+    ''' Whether an Edit button's handler goes on: always for the button; for its grid's double-click only on a row
+    ''' cell or the row indicator, and not with the right button (as the archive policies' list).
+    ''' </summary>
+    Private Function OnRow(ByVal sender As Object, ByVal e As EventArgs) As Boolean
+        Dim gv As DevExpress.XtraGrid.Views.Grid.GridView = TryCast(If(TypeOf sender Is DevExpress.XtraGrid.GridControl, CType(sender, DevExpress.XtraGrid.GridControl).MainView, sender), DevExpress.XtraGrid.Views.Grid.GridView)
+        If gv Is Nothing Then Return True
+        Dim m As DevExpress.Utils.DXMouseEventArgs = DevExpress.Utils.DXMouseEventArgs.GetMouseArgs(e)
+        Dim hit As String = gv.CalcHitInfo(m.Location).HitTest.ToString
+        Return m.Button <> MouseButtons.Right AndAlso (hit = "RowCell" OrElse hit = "RowIndicator")
+    End Function
 
     Private Sub cmdDeleteUser_Click(sender As Object, e As EventArgs) Handles cmdDeleteUser.Click
         DeleteUser(gvUsers, 0)
@@ -1049,7 +1061,7 @@ Partial Public Class frmServer
     End Sub
 
     Private Sub cmdEditGroup_Click(sender As Object, e As EventArgs) Handles cmdEditGroup.Click, gdGroup.DoubleClick
-        If gvGroup.FocusedRowHandle >= 0 Then OpenGroup(CStr(gvGroup.GetFocusedRowCellValue("GROUPID")))
+        If gvGroup.FocusedRowHandle >= 0 AndAlso OnRow(sender, e) Then OpenGroup(CStr(gvGroup.GetFocusedRowCellValue("GROUPID")))
     End Sub
 
     ''' <summary>Deletes the group and its memberships; the administrators' group GR0001 stays.</summary>
@@ -1089,7 +1101,7 @@ Partial Public Class frmServer
 
     Private Sub btnExditExtUser_Click(sender As Object, e As EventArgs) Handles btnExditExtUser.Click, gdExtUser.DoubleClick
         Try
-            If gvExtUser.FocusedRowHandle < 0 Then Exit Sub
+            If gvExtUser.FocusedRowHandle < 0 OrElse Not OnRow(sender, e) Then Exit Sub
             Using frm As New FrmExternalUser(2, strUserId, CStr(gvExtUser.GetFocusedRowCellValue("USERID")))
                 If frm.ShowDialog(Me) = DialogResult.OK Then FillExternalUsers()
             End Using
@@ -1116,7 +1128,7 @@ Partial Public Class frmServer
     End Sub
 
     Private Sub btnConcEdit_Click(sender As Object, e As EventArgs) Handles btnConcEdit.Click, gdConcUser.DoubleClick
-        If gvConcUser.FocusedRowHandle >= 0 Then OpenUser(CStr(gvConcUser.GetFocusedRowCellValue("USERID")), 1)
+        If gvConcUser.FocusedRowHandle >= 0 AndAlso OnRow(sender, e) Then OpenUser(CStr(gvConcUser.GetFocusedRowCellValue("USERID")), 1)
     End Sub
 
     Private Sub btnConcDelete_Click(sender As Object, e As EventArgs) Handles btnConcDelete.Click
@@ -1191,7 +1203,7 @@ Partial Public Class frmServer
     End Sub
 
     Private Sub cmdEditWatchFolder_Click(sender As Object, e As EventArgs) Handles cmdEditWatchFolder.Click, gvSWF.DoubleClick
-        If gvSWF.FocusedRowHandle >= 0 Then OpenWatchFolder(CStr(gvSWF.GetFocusedRowCellValue("WFID")), False)
+        If gvSWF.FocusedRowHandle >= 0 AndAlso OnRow(sender, e) Then OpenWatchFolder(CStr(gvSWF.GetFocusedRowCellValue("WFID")), False)
     End Sub
 
     Private Sub cmdDelWatchFolder_Click(sender As Object, e As EventArgs) Handles cmdDelWatchFolder.Click
@@ -1203,7 +1215,7 @@ Partial Public Class frmServer
     End Sub
 
     Private Sub btnEditAdvImp_Click(sender As Object, e As EventArgs) Handles btnEditAdvImp.Click, gvAdvancedImport.DoubleClick
-        If gvAdvancedImport.FocusedRowHandle >= 0 Then OpenWatchFolder(CStr(gvAdvancedImport.GetFocusedRowCellValue("WFID")), True)
+        If gvAdvancedImport.FocusedRowHandle >= 0 AndAlso OnRow(sender, e) Then OpenWatchFolder(CStr(gvAdvancedImport.GetFocusedRowCellValue("WFID")), True)
     End Sub
 
     Private Sub btnDelAdvImp_Click(sender As Object, e As EventArgs) Handles btnDelAdvImp.Click
@@ -1228,7 +1240,7 @@ Partial Public Class frmServer
     End Sub
 
     Private Sub btnEmailEdit_Click(sender As Object, e As EventArgs) Handles btnEmailEdit.Click, gvEmailCapture.DoubleClick
-        If gvEmailCapture.FocusedRowHandle >= 0 Then OpenEmailCapture(FileOpenMode.EDIT, CInt(gvEmailCapture.GetFocusedRowCellValue("EMAILCAPTUREID")))
+        If gvEmailCapture.FocusedRowHandle >= 0 AndAlso OnRow(sender, e) Then OpenEmailCapture(FileOpenMode.EDIT, CInt(gvEmailCapture.GetFocusedRowCellValue("EMAILCAPTUREID")))
     End Sub
 
     Private Sub btnEmailDelete_Click(sender As Object, e As EventArgs) Handles btnEmailDelete.Click
@@ -1282,7 +1294,7 @@ Partial Public Class frmServer
     End Sub
 
     Private Sub btnEditRule_Click(sender As Object, e As EventArgs) Handles btnEditRule.Click, gvAutoEmailConfig.DoubleClick
-        If gvAutoEmailConfig.FocusedRowHandle < 0 Then Exit Sub
+        If gvAutoEmailConfig.FocusedRowHandle < 0 OrElse Not OnRow(sender, e) Then Exit Sub
         OpenEmailJob(obveFen.EmailFileOpenMode.EDIT, CInt(gvAutoEmailConfig.GetFocusedRowCellValue("JOBID")))
     End Sub
 
@@ -1375,7 +1387,7 @@ Partial Public Class frmServer
     End Sub
 
     Private Sub btnEditDataExport_Click(sender As Object, e As EventArgs) Handles btnEditDataExport.Click, gdDataExport.DoubleClick
-        If gvDataExport.FocusedRowHandle < 0 Then Exit Sub
+        If gvDataExport.FocusedRowHandle < 0 OrElse Not OnRow(sender, e) Then Exit Sub
         OpenDataExport(frmDataExportEntry.OpenMode.EditEntry, CInt(gvDataExport.GetFocusedRowCellValue("JOBID")))
     End Sub
 
@@ -1577,7 +1589,7 @@ Partial Public Class frmServer
     End Sub
 
     Private Sub btnEditEForm_Click(sender As Object, e As EventArgs) Handles btnEditEForm.Click, gvEForms.DoubleClick
-        If gvEForms.FocusedRowHandle < 0 Then Exit Sub
+        If gvEForms.FocusedRowHandle < 0 OrElse Not OnRow(sender, e) Then Exit Sub
         OpenEForm(frmEForms.OpenMode.EditMode, gvEForms.GetFocusedRowCellValue("FORMID").ToString)
     End Sub
 

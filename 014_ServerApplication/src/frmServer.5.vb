@@ -542,7 +542,7 @@ Partial Public Class frmServer
     End Sub
 
     Private Sub cmdEditProf_Click(sender As Object, e As EventArgs) Handles cmdEditProf.Click, gdProfile.DoubleClick
-        If gvProfile.FocusedRowHandle >= 0 Then OpenProfile(CStr(gvProfile.GetFocusedRowCellValue("PROFILEID")))
+        If gvProfile.FocusedRowHandle >= 0 AndAlso OnRow(sender, e) Then OpenProfile(CStr(gvProfile.GetFocusedRowCellValue("PROFILEID")))
     End Sub
 
     ''' <summary>
@@ -559,7 +559,7 @@ Partial Public Class frmServer
     End Sub
 
     Private Sub cmdEditProp_Click(sender As Object, e As EventArgs) Handles cmdEditProp.Click, gdProperty.DoubleClick
-        If gvProperty.FocusedRowHandle >= 0 Then OpenProperty(CStr(gvProperty.GetFocusedRowCellValue("PROPERTYID")))
+        If gvProperty.FocusedRowHandle >= 0 AndAlso OnRow(sender, e) Then OpenProperty(CStr(gvProperty.GetFocusedRowCellValue("PROPERTYID")))
     End Sub
 
     ''' <summary>Deletes an index with its values; one that a profile lists stays.</summary>

@@ -114,7 +114,7 @@ Public Class ctlWorkflow
     ''' <summary>
     ''' A workflow drawn in the designer opens there again; the others open in the step dialogs.
     ''' </summary>
-    Private Sub btnEdit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnEdit.Click, gdWorkflow.DoubleClick
+    Private Sub btnEdit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnEdit.Click
         Try
             If gvWorkflow.SelectedRowsCount = 0 Then Exit Sub
             Dim WFID As String = gvWorkflow.GetFocusedRowCellValue("WFID").ToString
@@ -133,6 +133,15 @@ Public Class ctlWorkflow
         Finally
             OptimizeMemory()
         End Try
+    End Sub
+    ''' <summary>
+    ''' A right-button double-click is ignored. Only a double-click on a row cell or the row indicator opens the
+    ''' workflow.
+    ''' </summary>
+    Private Sub gdWorkflow_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles gdWorkflow.DoubleClick
+        Dim m As DevExpress.Utils.DXMouseEventArgs = DevExpress.Utils.DXMouseEventArgs.GetMouseArgs(e)
+        Dim hit As String = gvWorkflow.CalcHitInfo(m.Location).HitTest.ToString
+        If m.Button <> MouseButtons.Right AndAlso (hit = "RowCell" OrElse hit = "RowIndicator") Then btnEdit.PerformClick()
     End Sub
     Private Sub btnCopy_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCopy.Click
         Try

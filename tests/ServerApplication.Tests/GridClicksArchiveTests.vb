@@ -5,8 +5,8 @@ Imports DevExpress.XtraGrid.Views.Grid
 Imports Microsoft.Win32.TaskScheduler
 Imports Server_Application
 
-' The main window's Archive button, the data export grid's Set task link and the certificates grid's tick box, each
-' clicked as a user clicks it.
+' The main window's Archive button, the data export grid's Set task link, the certificates grid's tick box and the
+' users grid's double-click, each clicked as a user clicks it.
 <Collection("db")>
 Public Class GridClicksArchiveTests
     Private Shared ReadOnly Tasks As String = Path.Combine(Path.GetTempPath(), "dvsb-tasks-" & Guid.NewGuid.ToString("N"))
@@ -58,6 +58,29 @@ Public Class GridClicksArchiveTests
             Click(f, "btnRevokeCert")
         End Using
         Assert.Equal(2, CInt(SqlServerFixture.Scalar("SELECT STATUS FROM CERTIFICATES WHERE CRID='CR0911'")))
+        f.Dispose()
+    End Sub
+
+    ' A double-click below the users' rows opens no user; one on jane's row opens her in the user dialog.
+    <Fact>
+    Public Sub ADoubleClickBelowTheRowsOpensNothing()
+        Dim f As frmServer = Open("frmServer_trvLeft_Node4")
+        Dim gd As GridControl = Boxes.Find(Of GridControl)(f, "gdUsers")
+        Dim d As DataGridView = gd.Controls.OfType(Of DataGridView)().First
+        Dim cell As System.Drawing.Rectangle = d.GetCellDisplayRectangle(d.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.DataPropertyName = "USERNAME").Index, Rows(CType(gd.MainView, GridView), "USERNAME").IndexOf("jane"), False)
+        Dim opened As New List(Of String)
+        Using b As New Boxes
+            b.On(Of FrmDVnewuser)(Sub(u)
+                                      opened.Add(Boxes.Find(Of DevExpress.XtraEditors.TextEdit)(u, "txtUser").Text)
+                                      u.DialogResult = DialogResult.Cancel
+                                  End Sub)
+            For Each y As Integer In {d.GetRowDisplayRectangle(d.RowCount - 1, False).Bottom + 10, cell.Y + 5}
+                For Each m As String In {"OnMouseDown", "OnMouseUp", "OnMouseDown", "OnDoubleClick", "OnMouseUp"}
+                    GetType(Control).GetMethod(m, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(d, {New MouseEventArgs(MouseButtons.Left, 2, cell.X + 5, y, 0)})
+                Next
+            Next
+        End Using
+        Assert.Equal({"jane"}, opened)
         f.Dispose()
     End Sub
 End Class
