@@ -131,11 +131,12 @@ namespace DevExpress.Web
         internal readonly HashSet<int> rows = new HashSet<int>();
         internal GridViewSelection(ASPxGridView g) { grid = g; }
         public void SelectRow(int visibleIndex) { if (grid.SettingsBehavior.AllowSelectSingleRowOnly) rows.Clear(); rows.Add(visibleIndex); }
-        public void SelectRowByKey(object keyValue) { int i = grid.FindVisibleIndexByKeyValue(keyValue); if (i >= 0) SelectRow(i); }
+        internal readonly List<object> keys = new List<object>();   // rows selected by key before they were bound: selected once bound, as the real grid keeps its selection by key
+        public void SelectRowByKey(object keyValue) { int i = grid.FindVisibleIndexByKeyValue(keyValue); if (i >= 0) SelectRow(i); else keys.Add(keyValue); }
         public void UnselectRow(int visibleIndex) { rows.Remove(visibleIndex); }
         public void SetSelection(int visibleIndex, bool selected) { if (selected) SelectRow(visibleIndex); else UnselectRow(visibleIndex); }
         public void SelectAll() { for (int i = 0; i < grid.VisibleRowCount; i++) rows.Add(i); }
-        public void UnselectAll() { rows.Clear(); }
+        public void UnselectAll() { rows.Clear(); keys.Clear(); }
         public bool IsRowSelected(int visibleIndex) { return rows.Contains(visibleIndex); }
         public int Count { get { return rows.Count; } }
     }
@@ -263,6 +264,7 @@ namespace DevExpress.Web
             Selection.rows.RemoveWhere(i => i >= rows.Count);   // a selected row the new data no longer has is dropped
             AutoColumns();
             SortRows();
+            foreach (object k in Selection.keys.ToArray()) { Selection.keys.Remove(k); Selection.SelectRowByKey(k); }
             CreateTemplates();
             DataBound?.Invoke(this, EventArgs.Empty);
         }

@@ -1,6 +1,6 @@
 // Stand-in for DevExpress's ASPxMenu and ASPxPopupMenu: a list of items (nested) rendered as links that post back
 // the item's name; ItemClick is raised on the server for it. An item not Enabled/ClientEnabled is drawn greyed and
-// cannot be clicked; one not ClientVisible is hidden.
+// cannot be clicked, nor can its sub-items; one not ClientVisible is hidden.
 using System;
 using System.Collections.Generic;
 using System.Web.UI;
@@ -99,15 +99,15 @@ namespace DevExpress.Web
             make(Items);
         }
         protected override void OnInit(EventArgs e) { base.OnInit(e); EnsureChildControls(); }
-        protected override void RenderContents(HtmlTextWriter writer) { RenderItems(writer, Items); }
-        void RenderItems(HtmlTextWriter w, MenuItemCollection items)
+        protected override void RenderContents(HtmlTextWriter writer) { RenderItems(writer, Items, false); }
+        void RenderItems(HtmlTextWriter w, MenuItemCollection items, bool parentOff)
         {
             w.RenderBeginTag(HtmlTextWriterTag.Ul);
             foreach (var i in items)
             {
                 if (!i.Visible) continue;
                 w.AddAttribute("data-item-name", i.Name ?? "");
-                bool off = !i.Enabled || !i.ClientEnabled;   // a disabled item is drawn greyed, without a link, and cannot be clicked
+                bool off = parentOff || !i.Enabled || !i.ClientEnabled;   // a disabled item (and its sub-items, which it opens no more) is drawn greyed, without a link, and cannot be clicked
                 if (off) { w.AddAttribute("aria-disabled", "true"); w.AddStyleAttribute(HtmlTextWriterStyle.Color, "#999"); }
                 if (!i.ClientVisible) w.AddStyleAttribute(HtmlTextWriterStyle.Display, "none");
                 w.RenderBeginTag(HtmlTextWriterTag.Li);
@@ -116,7 +116,7 @@ namespace DevExpress.Web
                 w.RenderBeginTag(HtmlTextWriterTag.A);
                 w.WriteEncodedText(i.Text ?? i.Name ?? "");
                 w.RenderEndTag();
-                if (i.Items.Count > 0) RenderItems(w, i.Items);
+                if (i.Items.Count > 0) RenderItems(w, i.Items, off);
                 w.RenderEndTag();
             }
             w.RenderEndTag();

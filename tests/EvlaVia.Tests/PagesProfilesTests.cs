@@ -104,7 +104,7 @@ namespace EvlaVia.Tests
             string dropped = Drop("receipt.txt", "paid in full") + "♠" + Drop("bill.txt", "a second bill");
             const string url = "ImportFileEx.aspx?FDID=FD00000901";
             string form = Post(url, Get(url), new Dictionary<string, string> { { "__EVENTARGUMENT", "AttachFiles##" + dropped } });
-            form = Post(url, form, Indexes("31", "Stark", "DDLProfiles", "PF0091", "btnApplytoAll", "Apply to all"));
+            form = Post(url, form, Indexes("31", "Stark", "DDLProfiles", "PF0091", "btnApplytoAll", "Apply to all", "hfPropDS", Field(form, "hfPropDS")));   // the page's hidden state, as a browser posts it
             Assert.Contains("OnCloseClick('true');", Post(url, form, Indexes("31", "Stark", "DDLProfiles", "PF0091", "__EVENTARGUMENT", "ValidateProfileProperties")));
 
             object id = Sql("SELECT FILEID FROM CONTAINER WHERE FILENAME = 'receipt.txt' AND FOLDERID = 'FD00000901'");

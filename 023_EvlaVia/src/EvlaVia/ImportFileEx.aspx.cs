@@ -2826,10 +2826,10 @@ namespace EvlaVia
 
                 if (ds.Tables[tempfilename] == null)
                 {
-                    if (ViewState["DefaultProfileID"].ToString() != "" || RdgFilingMode.SelectedIndex != 0)
+                    if (ViewState["DefaultProfileID"].ToString() != "" || RdgFilingMode.SelectedIndex != 0 || DDLProfiles.Value != null)
                     {
                         string Profileid = "";
-                        if (RdgFilingMode.SelectedIndex == 0)
+                        if (RdgFilingMode.SelectedIndex == 0 && DDLProfiles.Value == null)   // the profile picked, which the panel shows, else the folder's
                         {
                             Profileid = ViewState["DefaultProfileID"].ToString();
                         }

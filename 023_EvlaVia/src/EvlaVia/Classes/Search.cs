@@ -144,6 +144,15 @@ namespace EvlaVia.Classes
                     // as the explorer's rows (ClsGrid): the extension's image where the site has one, else Others.png
                     string icon = ext.Length > 1 ? ext.Substring(1).ToLowerInvariant() + ".png" : "";
                     dr["ICON"] = icon != "" && File.Exists(System.Web.HttpContext.Current.Server.MapPath("images\\Folder\\" + icon)) ? icon : "Others.png";
+                    // the document's version, as the folder's list shows it (ClsGrid: none up to 1)
+                    using (var con = new SqlConnection(Common.GetConnStr()))
+                    {
+                        var cmd = new SqlCommand("SELECT ISNULL(VERSIONS, 0) FROM CONTAINER WHERE FILEID = @FILEID", con);
+                        cmd.Parameters.AddWithValue("@FILEID", id);
+                        con.Open();
+                        int version = Convert.ToInt32(cmd.ExecuteScalar());
+                        dr["VERSION"] = version <= 1 ? " " : version.ToString();
+                    }
                     if (f("FSIZE") != DBNull.Value)
                     {
                         dr["SIZE"] = Convert.ToDouble(f("FSIZE"));
