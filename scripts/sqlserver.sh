@@ -26,11 +26,12 @@ if ! listening; then
   for i in $(seq 1 100); do listening && break; sleep 0.1; done
   listening || { cat "$data/server.log"; exit 1; }
 fi
+# the installer's registry table (version, LNCULTURE), which every setup writes first (the logs name the version)
+setup="$root/examples/ServerSetup/bin/Debug/net48/ServerSetup.exe"
+[ -f "$setup" ] || dotnet build "$root/examples/ServerSetup/ServerSetup.vbproj" -v q -nologo
+mono "$setup" registry "$root/014_ServerApplication/src/bin/Debug/net48"
 if [ "$1" = "instance" ]; then
   csharp -r:System.Data.dll -e 'var c = new System.Data.SqlClient.SqlConnection("Data Source=127.0.0.1," + System.Environment.GetEnvironmentVariable("SQLSTANDIN_PORT") + ";User ID=sa;Password=" + System.Environment.GetEnvironmentVariable("DVSB_SAPWD") + ";Encrypt=True;TrustServerCertificate=True"); c.Open(); var n = new System.Data.SqlClient.SqlCommand("IF DB_ID(@n) IS NULL EXEC(N'"'"'CREATE DATABASE '"'"' + QUOTENAME(@n))", c); n.Parameters.AddWithValue("@n", System.Environment.GetEnvironmentVariable("DVSB_DB")); n.ExecuteNonQuery();' >/dev/null
-  setup="$root/examples/ServerSetup/bin/Debug/net48/ServerSetup.exe"
-  [ -f "$setup" ] || dotnet build "$root/examples/ServerSetup/ServerSetup.vbproj" -v q -nologo
-  mono "$setup" registry "$root/014_ServerApplication/src/bin/Debug/net48"
   echo "SQL Server stand-in on 127.0.0.1,$SQLSTANDIN_PORT with the empty database $DVSB_DB (data in $data)"
   exit 0
 fi
