@@ -141,6 +141,18 @@ CREATE TABLE PROFILEPROPERTIES (
     SEQUENCE INT NULL
 )
 GO
+-- The profile "Email" (General Email Attributes) that 014's e-mail capture rule dialog and watch folder wizard offer for
+-- mail: they look it up by its name and fill its indexes, by their names, from the mail (the capture service files the
+-- mail with them).
+INSERT INTO PROFILE (PROFILEID, PROFILENAME, PROFILEDESC) VALUES ('PF0004', 'Email', 'General Email Attributes')
+INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE, PROPERTYDESC, PROPERTYFLAG) VALUES
+('PR0038', 'From Name', 'Text', 'From Name', '1'), ('PR0039', 'From Email', 'Text', 'From Email', '1'),
+('PR0040', 'To', 'Text', 'To', '1'), ('PR0041', 'CC', 'Text', 'CC', '1'), ('PR0042', 'Subject', 'Text', 'Subject', '1'),
+('PR0043', 'Received', 'Date', 'Received', '1')
+INSERT INTO PROFILEPROPERTIES (PROFILEID, PROPERTYID, ORDERNO, SEQUENCE) VALUES
+('PF0004', 'PR0038', 1, 1), ('PF0004', 'PR0039', 2, 2), ('PF0004', 'PR0040', 3, 3), ('PF0004', 'PR0041', 4, 4),
+('PF0004', 'PR0042', 5, 5), ('PF0004', 'PR0043', 6, 6)
+GO
 CREATE TABLE PROPERTYVALUE (
     -- 055, 056: the value's number (AddStaticValue); 014's frmAddProperties reads the columns by position
     PID INT NULL,

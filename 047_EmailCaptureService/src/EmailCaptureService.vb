@@ -23,6 +23,8 @@ Public Class EmailCaptureService
         show_error = False
         ServicesStop = False
         EmailCapLocation = Path.Combine(Path.GetTempPath(), "Melranex", "EmailCapture") & "\"
+        ' The capture saves each mail there (SaveEml) before filing it, so the folder has to exist.
+        Directory.CreateDirectory(EmailCapLocation)
         captureTimer = New System.Threading.Timer(AddressOf CaptureTimer_Callback, Nothing, 0, 60000)
     End Sub
 

@@ -39,7 +39,7 @@ Module VaultPick
             New ArrayList From {SqlDbType.NVarChar, SqlDbType.VarChar, SqlDbType.Char, SqlDbType.Char}, New ArrayList From {-1, 11, 6, 10})
         Dim strFolderID As String = arrOut(0).ToString.Trim
         For Each sql As String In {"UPDATE FOLDERSTRUCTURE SET SECURITYID = 'SE' + SUBSTRING(FOLDERID, 3, 8) WHERE FOLDERID = @F AND SECURITYID IS NULL",
-                                   "INSERT INTO PROFILE (PROFILEID, PROFILENAME) SELECT 'PR0001', 'General' WHERE NOT EXISTS (SELECT 1 FROM PROFILE)",
+                                   "INSERT INTO PROFILE (PROFILEID, PROFILENAME) SELECT 'PR0001', 'General' WHERE NOT EXISTS (SELECT 1 FROM PROFILE WHERE PROFILEID = 'PR0001')",
                                    "INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE) SELECT 'PP0001', 'Reference', 'TEXT' WHERE NOT EXISTS (SELECT 1 FROM PROPERTIES WHERE PROPERTYID = 'PP0001')",
                                    "INSERT INTO PROFILEPROPERTIES (PROFILEID, PROPERTYID, ORDERNO, SEQUENCE, DEFAULTVALUE) SELECT 'PR0001', 'PP0001', 1, 1, 'REF-1' WHERE NOT EXISTS (SELECT 1 FROM PROFILEPROPERTIES WHERE PROFILEID = 'PR0001')"}
             db.cmdExecuteNonQuery(sql, New ArrayList From {"@F"}, New ArrayList From {strFolderID})

@@ -18,6 +18,7 @@ Partial Public NotInheritable Class SqlServerFixture
         SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\TORRIVEL\Server", "DBName", "DVSB")
         SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\TORRIVEL\Server", "TORRIVELSa", GalbeRio.ModMain.EncryptString("x", "1m22vvv5"))
         GetType(EmailCapture).Assembly.GetType("Email_Capture_Service.MainModule").GetField("EmailCapLocation").SetValue(Nothing, Path.Combine(Path.GetTempPath(), "dvsb-capture-" & Port) & "/")
+        Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "dvsb-capture-" & Port))
     End Sub
 
     Private Sub Stopping()
@@ -73,6 +74,27 @@ Public Class EmailCaptureServiceTests
         Assert.Equal(0, Captured("news.txt"))
         Assert.Equal("content of invoice4711.txt", System.Text.Encoding.UTF8.GetString(CType(SqlServerFixture.Scalar("SELECT DOCUMENT FROM CONTAINER WHERE FILENAME LIKE '%invoice4711.txt'"), Byte())))
         Assert.False(IsDBNull(SqlServerFixture.Scalar("SELECT RULELASTFETCHON FROM EMAILCAPTURERULEFILLING WHERE EMAILCAPTUREID=@p0", id)))
+    End Sub
+
+    ' A rule on the subject that captures the mail itself, as the rule dialog stores it with the profile "Email" and its
+    ' subject and sender mapped: the matching mail is filed as an .eml document with those values.
+    <Fact>
+    Public Sub RuleFilesTheMatchingMailItselfWithItsProfileValues()
+        Deliver("Invoice 4712", "invoice4712.txt")
+        Deliver("Reminder 4712", "reminder.txt")
+        Dim id As Integer = AddJob("Invoice mails", True, False, "Subject", "Invoice")
+        SqlServerFixture.Scalar("UPDATE EMAILCAPTUREFILLING SET ATTACHMENTSAVELOCATION='', EMAILBODYSAVELOCATION='FD00000001♠', EMAILFILENAME='<<Subject>>', " &
+            "EMAILPROFILEID=(SELECT PROFILEID FROM PROFILE WHERE PROFILENAME='Email') WHERE RULEFILLINGID IN (SELECT RULEFILLINGID FROM EMAILCAPTURERULEFILLING WHERE EMAILCAPTUREID=@p0)", id)
+        SqlServerFixture.Scalar("INSERT INTO EMAILCAPTUREEMAILPROPERTY (EMAILFILLINGID,PROPERTYID,PROPERTYVALUE) SELECT F.EMAILFILLINGID, P.PROPERTYID, '<<' + P.PROPERTYNAME + '>>' " &
+            "FROM EMAILCAPTUREFILLING F, EMAILCAPTURERULEFILLING R, PROPERTIES P WHERE F.RULEFILLINGID=R.RULEFILLINGID AND R.EMAILCAPTUREID=@p0 AND P.PROPERTYNAME IN ('Subject','From Email')", id)
+        Using service As New Email_Capture_Service.EmailCaptureService
+            service.CaptureTimer_Callback(Nothing)
+        End Using
+        Dim fileId As String = CStr(SqlServerFixture.Scalar("SELECT FILEID FROM CONTAINER WHERE FILENAME='Invoice 4712.eml' AND FOLDERID='FD00000001' AND PROFID=(SELECT PROFILEID FROM PROFILE WHERE PROFILENAME='Email')"))
+        Assert.Equal("Invoice 4712", SqlServerFixture.Scalar("SELECT V.PROPERTYVALUE FROM FILEPROPERTIES V, PROPERTIES P WHERE V.PROPERTYID=P.PROPERTYID AND P.PROPERTYNAME='Subject' AND V.FILEID=@p0", fileId))
+        Assert.Equal("billing@supplier.example", SqlServerFixture.Scalar("SELECT V.PROPERTYVALUE FROM FILEPROPERTIES V, PROPERTIES P WHERE V.PROPERTYID=P.PROPERTYID AND P.PROPERTYNAME='From Email' AND V.FILEID=@p0", fileId))
+        Assert.Contains("Subject: Invoice 4712", System.Text.Encoding.UTF8.GetString(CType(SqlServerFixture.Scalar("SELECT DOCUMENT FROM CONTAINER WHERE FILEID=@p0", fileId), Byte())))
+        Assert.Equal(0, Captured("Reminder 4712.eml"))
     End Sub
 
 End Class
