@@ -130,7 +130,8 @@ namespace SqlServerStandIn
             // A database's file as SQL Server names it: a Windows path, which the callers cut at its '\' (MONO_IOMAP maps it back).
             Conn.CreateFunction("tsql_dbfile", (string n) => Path.Combine(Program.DataDir, n + ".db").Replace('/', '\\'));
             Fn.Register(Conn);
-            Conn.CreateCollation("NOCASE", (a, b) => string.Compare(a, b, StringComparison.OrdinalIgnoreCase));
+            // as SQL Server's default collation: case and trailing spaces count for nothing ('Email ' = 'email')
+            Conn.CreateCollation("NOCASE", (a, b) => string.Compare(a.TrimEnd(' '), b.TrimEnd(' '), StringComparison.OrdinalIgnoreCase));
             Exec("PRAGMA journal_mode=WAL");
             Exec("CREATE TABLE IF NOT EXISTS __tsql_objects(name TEXT PRIMARY KEY COLLATE NOCASE, type TEXT, def TEXT)");
             foreach (var v in Views) Exec("CREATE TEMP VIEW IF NOT EXISTS " + v);
