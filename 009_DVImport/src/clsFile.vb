@@ -6,9 +6,9 @@ Imports GalbeRio.ModMain
 ''' Files the import list (MainModule.dsFile, as frmAddFileFolder.FillContainer leaves it) into the repository: each
 ''' FOLDERSTRUCTURE row's folder path under its destination through CREATEFOLDERPATH, then each CONTAINER row as a new
 ''' document of its folder (the destination for a file added by itself) through NEWFILE, named by DBO.FILEMAXNAME so
-''' that a name taken in the folder gets a number, with its content, its index values (FILEPROPERTIES by source path)
-''' and the destination's security and audit ids. strMaxFileID holds the id of the last document filed. A file that
-''' fails is logged and the others go on.
+''' that a name taken in the folder gets a number, with its content, its index values (FILEPROPERTIES by source path),
+''' the workflow picked for it and the destination's security and audit ids. strMaxFileID holds the id of the last
+''' document filed. A file that fails is logged and the others go on.
 ''' </summary>
 Public Class clsFile
     Public Shared strMaxFileID As String
@@ -50,12 +50,12 @@ Public Class clsFile
                 Dim drDest() As DataRow = If(ds.Tables.Contains("DESTINATIONFOLDER"), ds.Tables("DESTINATIONFOLDER").Select("FOLDERID = '" & strDest.Replace("'", "''") & "'"), New DataRow() {})
                 Dim strName As String = db.storeProcedureScalar("DBO.FILEMAXNAME", New ArrayList From {"FNAME", "FID"}, New ArrayList From {drFile("FILENAME").ToString, strFolder}).ToString
                 Dim arrNames As New ArrayList From {"FID", "FNAME", "FDESC", "FSIZE", "UID", "VERNOTE", "NOTES", "SECTIONID", "PROFILEID",
-                    "FLAGID", "SEID", "ATID", "PROPERTYIDS", "PROPERTYVALS", "DOCUMENT", "FILEID", "THUMBNAIL", "PAGECOUNT", "OCRFLAG"}
+                    "FLAGID", "SEID", "ATID", "PROPERTYIDS", "PROPERTYVALS", "DOCUMENT", "FILEID", "THUMBNAIL", "PAGECOUNT", "OCRFLAG", "WFID"}
                 Dim arrValues As New ArrayList From {strFolder, strName, drFile("FILEDESC"), New FileInfo(drFile("SFILEPATH").ToString).Length, strUserId,
                     drFile("VERSIONNOTE"), drFile("NOTES"), drFile("SECTIONID"), drFile("PROFID"),
                     If(IsDBNull(drFile("FLAGID")) OrElse CInt(drFile("FLAGID")) < 0, DBNull.Value, drFile("FLAGID")),
                     If(drDest.Length > 0, drDest(0)("SECURITYID"), DBNull.Value), If(drDest.Length > 0, drDest(0)("AUDITID"), DBNull.Value),
-                    strPropIds, strPropVals, File.ReadAllBytes(drFile("SFILEPATH").ToString), DBNull.Value, Column(drFile, "THUMBNAIL"), Column(drFile, "PAGECOUNT"), Column(drFile, "OCR_FLAG")}
+                    strPropIds, strPropVals, File.ReadAllBytes(drFile("SFILEPATH").ToString), DBNull.Value, Column(drFile, "THUMBNAIL"), Column(drFile, "PAGECOUNT"), Column(drFile, "OCR_FLAG"), Column(drFile, "WFID")}
                 Dim arrDirections As New ArrayList
                 Dim arrTypes As New ArrayList
                 Dim arrSizes As New ArrayList

@@ -2135,7 +2135,8 @@ GO
 -- (@PROPERTYIDS ended and separated by commas, @PROPERTYVALS by ♠, item N of each belonging together);
 -- @FILEID returns its id. FILE_STATUS NEWVERSION / OVERWRITE (a duplicate name in an import): the folder's document
 -- SRCFLID or FILEID (as sent in), else the one named FNAME, takes the content as a new version (NEWFILEVERSION) or in
--- place of its own, and @FILEID returns its id; when there is none, and for NEWFILE / KEEPBOTH, a new document is stored.
+-- place of its own, and @FILEID returns its id; when there is none, and for NEWFILE / KEEPBOTH, a new document is stored,
+-- which starts the workflows its folder and its profile trigger and the workflow @WFID at its first step, each once.
 CREATE PROCEDURE NEWFILE @OPERATION VARCHAR(20) = NULL, @FILE_STATUS VARCHAR(20) = NULL, @SRCFLID VARCHAR(10) = NULL,
     @FID VARCHAR(10), @FNAME NVARCHAR(255), @FDESC NVARCHAR(MAX) = NULL, @FSIZE BIGINT = NULL, @UID CHAR(6) = NULL,
     @VERNOTE NVARCHAR(MAX) = NULL, @THUMBNAIL VARBINARY(MAX) = NULL, @NOTES NVARCHAR(MAX) = NULL, @LINKTO VARCHAR(MAX) = NULL,
@@ -2145,12 +2146,12 @@ CREATE PROCEDURE NEWFILE @OPERATION VARCHAR(20) = NULL, @FILE_STATUS VARCHAR(20)
     @MODIFIEDDATE DATETIME = NULL, @ACCESSEDDATE DATETIME = NULL, @FILEID CHAR(10) = NULL OUTPUT,
     @DOCUMENT VARBINARY(MAX) = NULL, @DOCUMENTTYPE CHAR(1) = NULL, @BASEDATE DATETIME = NULL, @DISPOSITIONDATE DATETIME = NULL,
     @SERIESID CHAR(10) = NULL, @CUSTFIELDIDS VARCHAR(MAX) = NULL, @CUSTFIElDVALUES NVARCHAR(MAX) = NULL,
-    @HOLDTYPE NVARCHAR(MAX) = NULL, @HOLDREASON NVARCHAR(MAX) = NULL, @VOLUME FLOAT = NULL, @FLAGID INT = NULL, @WFID INT = NULL,
+    @HOLDTYPE NVARCHAR(MAX) = NULL, @HOLDREASON NVARCHAR(MAX) = NULL, @VOLUME FLOAT = NULL, @FLAGID INT = NULL, @WFID VARCHAR(10) = NULL,
     @HASHCODEB VARBINARY(MAX) = NULL
 AS
 BEGIN
     SET NOCOUNT ON;
-    DECLARE @NUM INT, @P1 INT, @P2 INT, @DUP VARCHAR(10)
+    DECLARE @NUM INT, @P1 INT, @P2 INT, @DUP VARCHAR(10), @STEPID VARCHAR(10), @BY NVARCHAR(MAX)
     IF @FILE_STATUS IN ('NEWVERSION', 'OVERWRITE')
         SELECT TOP 1 @DUP = FILEID FROM CONTAINER WHERE FOLDERID = @FID AND FILEDELETEFLAG = 'N'
             AND (FILEID IN (RTRIM(@SRCFLID), RTRIM(@FILEID)) OR FILENAME = @FNAME)
@@ -2196,6 +2197,11 @@ BEGIN
         SET @CUSTFIELDIDS = SUBSTRING(@CUSTFIELDIDS, @P1 + 1, LEN(@CUSTFIELDIDS))
         IF @P2 > 0 SET @CUSTFIElDVALUES = SUBSTRING(@CUSTFIElDVALUES, @P2 + 1, LEN(@CUSTFIElDVALUES))
     END
+    EXEC WF_WORKFLOWINITIATE_TRIGGER @PROFILEID, @FID, @FILEID
+    SELECT TOP 1 @STEPID = STEPID FROM WFSTEPS WHERE WFID = @WFID
+        AND NOT EXISTS (SELECT 1 FROM WFINSTANCEMASTER WHERE WFID = @WFID AND DOCIDS = @FILEID) ORDER BY ORDERNO
+    SELECT @BY = USERNAME FROM USERMASTER WHERE USERID = @UID
+    IF @STEPID IS NOT NULL EXEC WF_STARTINSTANCE @WFID, @STEPID, @FILEID, @FNAME, 1, @UID, @BY
 END
 GO
 -- ==== clsFileStream (004; 005, 022, 025, 038) and the downloads of 002, 009, 040, 042, 052 ====
@@ -4492,7 +4498,7 @@ BEGIN
     FROM WFINSTANCEDETAILS WHERE PROCESSID = @PROCESSID
 END
 GO
--- 023 EvlaVia, 056 ProfileProperty: a file (@FILEID) given the profile @PROFILEID, or filed in the folder @FOLDERID,
+-- 023 EvlaVia, 056 ProfileProperty, NEWFILE: a file (@FILEID) given the profile @PROFILEID, or filed in the folder @FOLDERID,
 -- starts each workflow whose profile trigger is that profile (whose folder triggers hold that folder): an instance at
 -- the workflow's first step, waiting for its participants, started by the profile (TRIGGERTYPE 3) or folder (2) by
 -- name, and its log rows. @INDEX and @INDEXVAL are passed empty by every caller.

@@ -342,4 +342,28 @@ Public Class DVImportTests
         Assert.Equal({"offer (1).txt", "offer.txt"}, Files("FD00000001"))
         SqlServerFixture.Scalar("DELETE FROM CONTAINER")
     End Sub
+    ' A workflow picked for the file in the import dialog starts with the new document at its first step, due as that
+    ' step says (1 day 04:30).
+    <Fact>
+    Public Sub AFileImportedWithAWorkflowPickedStartsItAtItsFirstStep()
+        Dim a As String = NewFile("claim.txt", "claim")
+        SqlServerFixture.Scalar("INSERT INTO WFMASTER (WFID,WFNAME,MANAGERS,ISVALID) VALUES ('WF00000091','Claims','UR0001',1)")
+        SqlServerFixture.Scalar("INSERT INTO WFSTEPS (STEPID,WFID,ORDERNO,STEPNAME,PARTICIPANTS,DUEBY,DUETIME) VALUES ('SI00000092','WF00000091',2,'Pay','UR0001',0,'01:00'),('SI00000091','WF00000091',1,'Review','UR0001',1,'04:30')")
+        Using bx As New Boxes
+            bx.On(Of frmAddFileFolder)(Sub(f)
+                                           Using bp As New Boxes
+                                               bp.On(Pick("CB00000001\FD00000001", "Repository\Main\Invoices"))
+                                               Invoke(f, "cmdPath_ButtonClick", f.cmdPath, Nothing)
+                                           End Using
+                                           Boxes.Find(Of LookUpEdit)(f, "lkpProfile").EditValue = "PR0001"
+                                           Boxes.Find(Of LookUpEdit)(f, "lkupWF").EditValue = "WF00000091"
+                                           f.cmdImport.PerformClick()
+                                       End Sub)
+            Call New clsIPC().MessageParse("SENDTODVSB?" & a)
+        End Using
+        Dim id As String = CStr(SqlServerFixture.Scalar("SELECT FILEID FROM CONTAINER WHERE FILENAME='claim.txt'"))
+        Assert.Equal({"SI00000091", "1710"}, {CStr(SqlServerFixture.Scalar("SELECT CURRENTSTEP FROM WFINSTANCEMASTER WHERE WFID='WF00000091' AND DOCIDS=@p0", id)),
+                     CStr(SqlServerFixture.Scalar("SELECT DATEDIFF(MINUTE, D.ASSIGNEDDATE, D.DUEDATE) FROM WFINSTANCEDETAILS D INNER JOIN WFINSTANCEMASTER I ON I.PROCESSID=D.PROCESSID WHERE I.DOCIDS=@p0", id))})
+        SqlServerFixture.Scalar("DELETE FROM CONTAINER")
+    End Sub
 End Class

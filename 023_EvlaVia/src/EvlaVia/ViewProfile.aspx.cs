@@ -945,7 +945,7 @@ namespace EvlaVia
                             sqry = "UPDATE FOLDERSTRUCTURE SET PROFID= '" + DDLProfiles.Value?.ToString().Replace("'", "''") + "' WHERE FOLDERID= '" + this.ViewState["FFID"].ToString().Replace("'", "''") + "'";
                         objClsDbOperations.cmdExecuteNonQuery(sqry);
 
-                        string strorgprofileid = ((DataTable)Session["DTProfileProps_ORG"]).Rows[0]["PROFILEID"].ToString();
+                        string strorgprofileid = ((DataTable)Session["DTProfileProps_ORG"]).Rows.Count > 0 ? ((DataTable)Session["DTProfileProps_ORG"]).Rows[0]["PROFILEID"].ToString() : "";
                         string strnewprfoileid = dtProfileProperties.Rows[0]["PROFILEID"].ToString();
                         if (strorgprofileid != strnewprfoileid)
                         {
