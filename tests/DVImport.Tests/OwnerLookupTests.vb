@@ -94,7 +94,7 @@ Public Class OwnerLookupTests
     End Sub
 
     ' Typed into the currency cell (Amount) and the list cell (Region), each ended with Enter: the amount is filed as
-    ' typed, the list cell with the entry its typed text finds.
+    ' typed, the list cell with the entry that begins with its typed text (N: North, not <Add New>).
     <Fact>
     Public Sub TypedAmountAndListEntryAreFiled()
         Dim a As String = Path.Combine(Path.GetTempPath(), "cells-" & Guid.NewGuid.ToString("N") & ".txt")
@@ -118,7 +118,7 @@ Public Class OwnerLookupTests
                                                End Using
                                                Boxes.Find(Of LookUpEdit)(f, "lkpProfile").EditValue = "PR0001"
                                                Dim gv = f.PropProf.gvProfile
-                                               For Each cell As String() In {({"PP0096", "1250.50"}), ({"PP0095", "North"})}
+                                               For Each cell As String() In {({"PP0096", "1250.50"}), ({"PP0095", "N"})}
                                                    gv.FocusedRowHandle = gv.LocateByValue("PROPERTYID", cell(0))
                                                    gv.FocusedColumn = gv.Columns("PROPERTYVALUE")
                                                    f.Activate()
@@ -153,5 +153,53 @@ Public Class OwnerLookupTests
             End Using
         End Try
         Assert.Equal({"1250.50", "North"}, values)
+    End Sub
+
+    ' A date typed into a date cell above the last row and ended with Enter as the window's message loop hands the key on:
+    ' the edit ends there, with the date in the cell.
+    <Fact>
+    Public Sub EnterEndsTheEditOfADateCellAboveTheLastRow()
+        Dim a As String = Path.Combine(Path.GetTempPath(), "date-" & Guid.NewGuid.ToString("N") & ".txt")
+        File.WriteAllText(a, "date memo")
+        SqlServerFixture.Scalar("INSERT INTO PROPERTIES (PROPERTYID,PROPERTYNAME,DATATYPE) VALUES ('PP0094','Signed On','Date'),('PP0093','Vendor','Text')")
+        SqlServerFixture.Scalar("INSERT INTO PROFILEPROPERTIES (PROFILEID,PROPERTYID,ORDERNO,SEQUENCE) VALUES ('PR0001','PP0094',2,2),('PR0001','PP0093',3,3)")
+        Dim editing As Boolean = True, row As Integer = -1, value As Object = Nothing
+        Try
+            Using bx As New Boxes(DialogResult.Yes)
+                bx.On(Of frmAddFileFolder)(Sub(f)
+                                               Using b As New Boxes
+                                                   b.On(Of OpenVault.frmOpenvault)(Sub(ov) VaultUser.Pick(ov, "Main", "Invoices"))
+                                                   GetType(frmAddFileFolder).GetMethod("cmdPath_ButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).Invoke(f, {f.cmdPath, Nothing})
+                                               End Using
+                                               Boxes.Find(Of LookUpEdit)(f, "lkpProfile").EditValue = "PR0001"
+                                               Dim gv = f.PropProf.gvProfile
+                                               row = gv.LocateByValue("PROPERTYID", "PP0094")
+                                               gv.FocusedRowHandle = row
+                                               gv.FocusedColumn = gv.Columns("PROPERTYVALUE")
+                                               f.Activate()
+                                               f.PropProf.gdProfile.Focus()
+                                               gv.ShowEditor()
+                                               Wait(3)
+                                               For Each ch As Char In "01/02/2025"
+                                                   Press(If(ch = "/"c, Keys.Divide, CType(AscW(ch), Keys)), ch)
+                                               Next
+                                               Dim box As Control = Application.OpenForms.Cast(Of Form).Select(Function(w) FocusedIn(w)).First(Function(c) c IsNot Nothing)
+                                               Dim m As System.Windows.Forms.Message = System.Windows.Forms.Message.Create(box.Handle, &H100, New IntPtr(Keys.Enter), IntPtr.Zero)
+                                               If Not box.PreProcessMessage(m) Then Press(Keys.Enter)
+                                               Wait(3)
+                                               editing = gv.IsEditing
+                                               row -= gv.FocusedRowHandle
+                                               value = gv.GetRowCellValue(gv.FocusedRowHandle, "PROPERTYVALUE")
+                                               f.cmdCancel.PerformClick()
+                                           End Sub)
+                Call New clsIPC().MessageParse("SENDTODVSB?" & a)
+            End Using
+        Finally
+            SqlServerFixture.Scalar("DELETE FROM PROFILEPROPERTIES WHERE PROPERTYID IN ('PP0094','PP0093')")
+            SqlServerFixture.Scalar("DELETE FROM PROPERTIES WHERE PROPERTYID IN ('PP0094','PP0093')")
+        End Try
+        Assert.False(editing)
+        Assert.Equal(0, row)
+        Assert.Equal(New Date(2025, 1, 2), value)
     End Sub
 End Class

@@ -118,4 +118,54 @@ Public Class EditorsProfilesMoreTests
         Assert.Equal("RegEx|[0-9]{3}|123|1", SqlServerFixture.Scalar("SELECT MASKTYPE + '|' + EDITMASK + '|' + SAMPLE + '|' + CAST(CUSTOM AS VARCHAR(1)) FROM MASK WHERE MASKNAME=@p0", mask))
         f.Dispose()
     End Sub
+
+    ' A Required box ticked in the profile dialog's assigned indexes is cleared by a click on it, and stays cleared.
+    <Fact>
+    Public Sub ARequiredTickIsClearedByAClick()
+        Dim index As String = "i" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim profile As String = "p" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim f As frmServer = Open("frmServer_trvLeft_Node7")
+        Dim tabs As DevExpress.XtraTab.XtraTabControl = Boxes.Find(Of DevExpress.XtraTab.XtraTabControl)(f, "tcProfileProperty")
+        Using b As New Boxes(DialogResult.Yes)
+            tabs.SelectedTabPage = Boxes.Find(Of DevExpress.XtraTab.XtraTabPage)(f, "XtraTabPage3")
+            b.On(Of frmAddProperties)(Sub(d)
+                                          Boxes.Find(Of TextEdit)(d, "txtProperty").Text = index
+                                          Click(d, "cmdSave")
+                                          If d.Visible Then d.Close()
+                                      End Sub)
+            Click(f, "cmdAddProp")
+            Dim pid As String = CStr(SqlServerFixture.Scalar("SELECT PROPERTYID FROM PROPERTIES WHERE PROPERTYNAME=@p0", index))
+            tabs.SelectedTabPage = Boxes.Find(Of DevExpress.XtraTab.XtraTabPage)(f, "XtraTabPage1")
+            Dim shown As New List(Of Object)
+            Dim dialog As Action(Of frmAddProfile) = Sub(d)
+                                                         If Boxes.Find(Of TextEdit)(d, "txtProfile").Text = "" Then
+                                                             Boxes.Find(Of TextEdit)(d, "txtProfile").Text = profile
+                                                             Dim avail As GridView = View(d, "gdAvailProp")
+                                                             avail.ClearSelection()
+                                                             avail.SelectRow(Rows(avail, "PROPERTYID").IndexOf(pid))
+                                                             Click(d, "cmdAdd")
+                                                         End If
+                                                         shown.Add(View(d, "gdAssgProp").GetRowCellValue(0, "REQUIRED FIELD"))
+                                                         ClickCell(Boxes.Find(Of DevExpress.XtraGrid.GridControl)(d, "gdAssgProp"), 0, "REQUIRED FIELD")
+                                                         Click(d, "cmdSave")
+                                                         If d.Visible Then d.Close()
+                                                     End Sub
+            b.On(Of frmAddProfile)(dialog)
+            Click(f, "cmdAddProf")
+            Dim prof As String = CStr(SqlServerFixture.Scalar("SELECT PROFILEID FROM PROFILE WHERE PROFILENAME=@p0", profile))
+            Assert.True(CBool(SqlServerFixture.Scalar("SELECT REQUIREDFIELD FROM PROFILEPROPERTIES WHERE PROFILEID=@p0", prof)))
+            Dim gvProf As GridView = View(f, "gdProfile")
+            gvProf.FocusedRowHandle = Rows(gvProf, "PROFILENAME").IndexOf(profile)
+            b.On(Of frmAddProfile)(dialog)
+            Click(f, "cmdEditProf")
+            Assert.False(CBool(SqlServerFixture.Scalar("SELECT REQUIREDFIELD FROM PROFILEPROPERTIES WHERE PROFILEID=@p0", prof)))
+            b.On(Of frmAddProfile)(Sub(d)
+                                       shown.Add(View(d, "gdAssgProp").GetRowCellValue(0, "REQUIRED FIELD"))
+                                       d.Close()
+                                   End Sub)
+            Click(f, "cmdEditProf")
+            Assert.Equal(New Object() {False, True, False}, shown.Select(Function(v) CBool(If(IsDBNull(v), False, v))).Cast(Of Object).ToArray)
+        End Using
+        f.Dispose()
+    End Sub
 End Class

@@ -515,7 +515,7 @@ namespace DevExpress.XtraEditors
             CheckAutoSearchText(false);
         }
         protected virtual void CheckAutoSearchText(bool emptyAutoSearchText) { if (emptyAutoSearchText) AutoSearchText = ""; }
-        // a key typed into a lookup whose text box takes no typing searches its list (FindItem): the entry the typed text finds
+        // a key typed into a lookup whose text box takes no typing searches its list (KeySearch): the entry the typed text finds
         // is chosen (a key that finds none is dropped), shown in the open list, which the first key opens under ImmediatePopup;
         // a space before any text is no search (it opens the list)
         protected override void OnKeyPress(KeyPressEventArgs e)
@@ -523,7 +523,7 @@ namespace DevExpress.XtraEditors
             base.OnKeyPress(e);
             if (e.Handled || Properties.TextEditStyle != TextEditStyles.DisableTextEditor || Properties.ReadOnly || char.IsControl(e.KeyChar) || AutoSearchText.Length == 0 && e.KeyChar == ' ') return;
             e.Handled = true;
-            var i = FindItem(AutoSearchText + e.KeyChar, 0);
+            var i = KeySearch(AutoSearchText + e.KeyChar);
             if (i < 0) return;
             AutoSearchText += e.KeyChar; picked = false;
             ChangeEditValue(Properties.GetDataSourceValue(Properties.ValueMember, i), true);
@@ -531,6 +531,7 @@ namespace DevExpress.XtraEditors
             if (IsPopupOpen) FocusItem(i); else if (Properties.ImmediatePopup) ShowPopup();
         }
         protected virtual void FocusItem(int i) { }
+        internal virtual int KeySearch(string text) => FindItem(text, 0);
         protected virtual int FindItem(string text, int startIndex)
         {
             var l = Properties.List; if (l == null || text == null) return -1;

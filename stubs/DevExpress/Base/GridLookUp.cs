@@ -68,6 +68,9 @@ namespace DevExpress.XtraEditors
             picked = true; return true;
         }
         protected override void FocusItem(int i) => Properties.PopupView.FocusedRowHandle = i;
+        // a key typed while the text box takes no typing goes to the popup's rows, which find the row that begins with the
+        // typed text (the popup's filter in that mode), not the editor's own FindItem
+        internal override int KeySearch(string text) => base.FindItem(text, 0);
         protected internal override object PopupResult()
         {
             // the list's row of a typed value becomes its chosen row

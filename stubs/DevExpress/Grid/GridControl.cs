@@ -111,12 +111,12 @@ namespace DevExpress.XtraGrid
     {
         public GridDataGridView() { DoubleBuffered = true; }
         protected override void OnDataError(bool displayErrorDialogIfNoHandler, DataGridViewDataErrorEventArgs e) { e.ThrowException = false; }
-        // Enter in a cell's in-place editor comes here (the table moves a row down); the edit ends also where it cannot
+        // Enter in a cell's in-place editor goes on to the editor (its KeyDown ends the edit and the row stays focused, as on
+        // the real grid); the table moves no row down
         protected override bool ProcessDialogKey(Keys keyData)
         {
-            var done = base.ProcessDialogKey(keyData);
-            if (keyData == Keys.Enter && (Parent as GridControl)?.MainViewCore is ColumnView v) v.CloseOnEnter();
-            return done;
+            if (keyData == Keys.Enter && (Parent as GridControl)?.MainViewCore is ColumnView v && v.ActiveEditor != null) return false;
+            return base.ProcessDialogKey(keyData);
         }
     }
 

@@ -122,7 +122,7 @@ namespace DevExpress.XtraGrid.Views.Base
             ed.KeyDown += (s, e) =>
             {
                 if (e.KeyCode == Keys.Escape) { CloseInplace(false); d.Focus(); e.Handled = true; }
-                else if (e.KeyCode == Keys.Enter || e.KeyCode == Keys.Tab) { CloseInplace(true); d.Focus(); e.Handled = true; }
+                else if (e.KeyCode == Keys.Enter || e.KeyCode == Keys.Tab) { CloseOnEnter(); e.Handled = true; }
             };
             d.Controls.Add(ed); ed.Focus();
             ShownEditor?.Invoke(this, EventArgs.Empty);
@@ -147,8 +147,8 @@ namespace DevExpress.XtraGrid.Views.Base
             if (post && !Equals(ed.EditValue, GetRowCellValue(editRow, editCol))) SetRowCellValue(editRow, editCol, ed.EditValue);
             ed.Parent?.Controls.Remove(ed); ed.Dispose();
         }
-        // Enter ends the edit of the cell's in-place editor (where the table moves no row down: the last row); the focus the
-        // table takes back from it is no focus of the view's from another control
+        // Enter ends the edit of the cell's in-place editor in any row; the focus the table takes back from it is no focus of
+        // the view's from another control
         internal void CloseOnEnter() { if (editor == null) return; ownFocus = true; try { CloseInplace(true); Dgv.Focus(); } finally { ownFocus = false; } }
         internal DataGridView Dgv => GridControl?.Dgv;
         bool IsMain => GridControl != null && GridControl.MainViewCore == this;
@@ -389,7 +389,9 @@ namespace DevExpress.XtraGrid.Views.Base
                 if (d.IsCurrentCellDirty) d.CommitEdit(DataGridViewDataErrorContexts.Commit);
                 if (EditorFor(e.RowIndex, col, true) is RepositoryItemCheckEdit ce)
                 {
-                    var ed = ce.CreateEditor(); ed.EditValue = d.Rows[e.RowIndex].Cells[e.ColumnIndex].Value; editor = ed; editRow = e.RowIndex; editCol = col;
+                    // the editor holds the clicked state (the cell's edited value) when CheckedChanged fires, as on the real control
+                    var v = d.Rows[e.RowIndex].Cells[e.ColumnIndex].EditedFormattedValue;
+                    var ed = ce.CreateEditor(); ed.EditValue = Equals(v, true) || Equals(v, CheckState.Checked) ? ce.ValueChecked : Equals(v, CheckState.Indeterminate) ? ce.ValueGrayed : ce.ValueUnchecked; editor = ed; editRow = e.RowIndex; editCol = col;
                     try { ce.RaiseCheckedChanged(ed); } finally { editor = null; }
                 }
             };
