@@ -83,6 +83,8 @@ Public Class EditorsProfilesMoreTests
                                        Click(d, "cmdSave")
                                        If d.Visible Then d.Close()
                                    End Sub)
+            ' the list is filled again after a save: the profile's row is clicked again
+            gvProf.FocusedRowHandle = Rows(gvProf, "PROFILENAME").IndexOf(profile)
             Click(f, "cmdEditProf")
             Dim saved As String = CStr(SqlServerFixture.Scalar("SELECT CAST(ID AS NVARCHAR(10)) FROM EXT_PROFILE_DETAIL WHERE PROFILEID=@p0", prof))
             Assert.Equal(saved, ext)
