@@ -356,7 +356,11 @@ Public Class DVImportTests
                                                Invoke(f, "cmdPath_ButtonClick", f.cmdPath, Nothing)
                                            End Using
                                            Boxes.Find(Of LookUpEdit)(f, "lkpProfile").EditValue = "PR0001"
-                                           Boxes.Find(Of LookUpEdit)(f, "lkupWF").EditValue = "WF00000091"
+                                           ' the user clicks the Workflow box's button and the workflow in its list
+                                           Dim wf As LookUpEdit = Boxes.Find(Of LookUpEdit)(f, "lkupWF")
+                                           wf.PerformClick(wf.Properties.Buttons(0))
+                                           CType(wf.PopupWindow.Controls(0), ListView).Items.Cast(Of ListViewItem).First(Function(i) i.Text = "Claims").Selected = True
+                                           wf.ClosePopup()
                                            f.cmdImport.PerformClick()
                                        End Sub)
             Call New clsIPC().MessageParse("SENDTODVSB?" & a)

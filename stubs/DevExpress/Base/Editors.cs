@@ -348,12 +348,12 @@ namespace DevExpress.XtraEditors
         protected virtual Popup.PopupBaseForm CreatePopupForm() => new Popup.PopupBaseForm(this);
         protected internal virtual object PopupResult() => EditValue;
         protected internal virtual bool AcceptOnOutsideClick => false;
+        // the action button (the first, whatever its kind) opens or closes the list as it is pressed, before ButtonClick
         protected override void OnButtonClick(ButtonPressedEventArgs e)
         {
-            base.OnButtonClick(e);
-            var k = e.Button.Kind;
-            if (e.Button.Index == 0 && (k == ButtonPredefines.Combo || k == ButtonPredefines.DropDown || k == ButtonPredefines.Down) && !Properties.ReadOnly)
+            if (e.Button.Index == 0 && !Properties.ReadOnly)
             { if (IsPopupOpen) ClosePopup(); else ShowPopup(); }
+            base.OnButtonClick(e);
         }
         public virtual void ShowPopup()
         {
