@@ -248,6 +248,28 @@ Public Class DVImportTests
         End Using
         Assert.Contains(texts, Function(t) t.StartsWith(Boxes.Msg("A62")))
     End Sub
+    ' Escape in the Flag box's open list closes the list only: the dialog stays open.
+    <Fact>
+    Public Sub EscapeInAnOpenListClosesTheListOnly()
+        Dim a As String = NewFile("flag.txt", "flag")
+        Dim open As Boolean() = Nothing
+        Using bx As New Boxes
+            bx.On(Of frmAddFileFolder)(Sub(f)
+                                           Dim cmb = Boxes.Find(Of ImageComboBoxEdit)(f, "cmbIcon")
+                                           cmb.PerformClick(cmb.Properties.Buttons(0))
+                                           ' the key down and up as the message loop hands them to the focused box
+                                           Dim box As Control = cmb.Controls.OfType(Of TextBox).First
+                                           For Each msg As Integer In {&H100, &H101}
+                                               Dim m As System.Windows.Forms.Message = System.Windows.Forms.Message.Create(box.Handle, msg, New IntPtr(Keys.Escape), IntPtr.Zero)
+                                               If box.PreProcessControlMessage(m) <> PreProcessControlState.MessageProcessed Then GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, {m})
+                                           Next
+                                           open = {cmb.IsPopupOpen, f.Visible}
+                                           f.cmdCancel.PerformClick()
+                                       End Sub)
+            Call New clsIPC().MessageParse("SENDTODVSB?" & a)
+        End Using
+        Assert.Equal({False, True}, open)
+    End Sub
     ' ADSV as the Office add-ins send it: the document is filed and its id goes back; saved locally, the reply says so.
     <Fact>
     Public Sub AdsvFilesTheAddinsDocumentAndRepliesWithItsId()

@@ -386,6 +386,7 @@ namespace DevExpress.XtraEditors
         public void ClosePopup() => ClosePopup(PopupCloseMode.Normal);
         protected internal void ClosePopup(PopupCloseMode mode)
         {
+            cancelled = mode == PopupCloseMode.Cancel;
             Application.Idle -= CloseWhenHidden;
             Application.RemoveMessageFilter(this);
             if (!IsPopupOpen) return;
@@ -402,6 +403,15 @@ namespace DevExpress.XtraEditors
         }
         protected virtual void AcceptPopupValue(object value) => ChangeEditValue(value, true);
         public void CancelPopup() => ClosePopup(PopupCloseMode.Cancel);
+        // Escape in the open list closes the list only: the form's key preview (a dialog's Escape) sees neither the key nor its release
+        bool cancelled;
+        protected override bool ProcessKeyPreview(ref Message m)
+        {
+            var esc = (Keys)(int)m.WParam == Keys.Escape;
+            if (m.Msg == 0x100) { cancelled = false; if (esc && IsPopupOpen) return false; }
+            else if (m.Msg == 0x101 && esc && cancelled) { cancelled = false; return false; }
+            return base.ProcessKeyPreview(ref m);
+        }
         protected override void OnKeyDown(KeyEventArgs e)
         {
             if (IsPopupOpen && PopupKey(e.KeyCode)) { e.Handled = true; return; }
