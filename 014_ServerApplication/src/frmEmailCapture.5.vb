@@ -670,9 +670,7 @@ Partial Public Class frmEmailCapture
 
     ''' <summary>Only a double-click on a row cell or the row indicator opens the rule; a right-button one is ignored.</summary>
     Private Sub gdRulesList_DoubleClick(sender As Object, e As EventArgs) Handles gdRulesList.DoubleClick
-        Dim m As DevExpress.Utils.DXMouseEventArgs = DevExpress.Utils.DXMouseEventArgs.GetMouseArgs(e)
-        Dim hit As String = gvRulesList.CalcHitInfo(m.Location).HitTest.ToString
-        If m.Button <> MouseButtons.Right AndAlso (hit = "RowCell" OrElse hit = "RowIndicator") Then btnEditRule.PerformClick()
+        If frmServer.OnRow(sender, e) Then btnEditRule.PerformClick()
     End Sub
 
     Private Sub gvRulesList_MouseUp(sender As Object, e As MouseEventArgs) Handles gvRulesList.MouseUp

@@ -1009,7 +1009,7 @@ Partial Public Class frmServer
     ''' Whether an Edit button's handler goes on: always for the button; for its grid's double-click only on a row
     ''' cell or the row indicator, and not with the right button (as the archive policies' list).
     ''' </summary>
-    Private Function OnRow(ByVal sender As Object, ByVal e As EventArgs) As Boolean
+    Friend Shared Function OnRow(ByVal sender As Object, ByVal e As EventArgs) As Boolean
         Dim gv As DevExpress.XtraGrid.Views.Grid.GridView = TryCast(If(TypeOf sender Is DevExpress.XtraGrid.GridControl, CType(sender, DevExpress.XtraGrid.GridControl).MainView, sender), DevExpress.XtraGrid.Views.Grid.GridView)
         If gv Is Nothing Then Return True
         Dim m As DevExpress.Utils.DXMouseEventArgs = DevExpress.Utils.DXMouseEventArgs.GetMouseArgs(e)
