@@ -72,8 +72,6 @@ key.SetValue("Adminpwd", Enc(adminPwd));
 key.SetValue("DocsLocation", Path.GetDirectoryName(docs) + @"\" + Path.GetFileName(docs));
 key.SetValue("InstallDBbyUs", "True");
 key.SetValue("FileStreamExist", "True");
-// The language the installer was run in (the alert service, 002, starts its timers only when it is set).
-key.SetValue("LNCULTURE", "en-US");
 // Service-down alerts on, as setup's installer (014 fmrser) leaves them: the alert service (002) reads it at each check.
 if (key.GetValue("SendServiceAlert") == null) key.SetValue("SendServiceAlert", "True");
 // The OCR service on, as setup's installer (014 fmrser) leaves it: Start all starts it then.
