@@ -270,7 +270,7 @@ namespace SqlServerStandIn
             {
                 if (N(a[0]) == null || N(a[1]) == null) return null;
                 int st = a.Length > 2 && N(a[2]) != null ? Math.Max(1, (int)Num(a[2])) : 1; var h = Str(a[1]);
-                if (st > h.Length) return (object)0L;
+                if (st > h.Length || Str(a[0]) == "") return (object)0L;   // an empty string is found nowhere, as under SQL Server
                 return (object)(long)(h.IndexOf(Str(a[0]), st - 1, StringComparison.OrdinalIgnoreCase) + 1);
             });
             c.CreateFunction("tsql_patindex", (object p, object s) =>

@@ -910,7 +910,8 @@ namespace EvlaVia
                         }
                         else
                         {
-                            ShowProfileProperties(ViewState["DefaultProfileID"].ToString());
+                            SetFileProfileProperties(ViewState["SelectedFileQueueID"].ToString(), null, true);   // a file with no profile keeps the panel's fields
+                            ShowFileProfileProperties(SelectFileQueueID);
                         }
 
                         if (dtCommon != null)
@@ -1584,9 +1585,12 @@ namespace EvlaVia
                     ds.Tables.Remove(FileQueueID);
 
                 System.Data.DataTable NT = new System.Data.DataTable();
-                NT = DT.Copy();
-                NT.TableName = FileQueueID;
-                ds.Tables.Add(NT);
+                if (DT != null)   // none: a file with no profile, which takes the panel's fields alone
+                {
+                    NT = DT.Copy();
+                    NT.TableName = FileQueueID;
+                    ds.Tables.Add(NT);
+                }
 
                 foreach (System.Data.DataRow dr in ds.Tables["IMPORTFILES"].Rows)
                 {
@@ -1932,7 +1936,8 @@ namespace EvlaVia
         {
             try
             {
-                string profileid = ((System.Data.DataSet)ViewState["DSFiles"]).Tables[FileQueueID].Rows[0]["PROFILEID"].ToString();
+                System.Data.DataTable dtFile = ((System.Data.DataSet)ViewState["DSFiles"]).Tables[FileQueueID];   // none: a file with no profile
+                string profileid = dtFile == null ? "" : dtFile.Rows[0]["PROFILEID"].ToString();
                 DDLProfiles.Value = profileid;
 
                 using (ClsProfile objProfile = new ClsProfile())
@@ -1941,7 +1946,7 @@ namespace EvlaVia
                     objProfile.blnShowDynProp = true;
                     objProfile.blndynamicfilename = true;
                     System.Data.DataTable[] dt = objProfile.GetProfilePropertiesDBValues(profileid, FolderID, false);
-                    if (dt[0].Rows[0]["ISEXTERNAL"].ToString() == "False")
+                    if (dt[0].Rows.Count == 0 || dt[0].Rows[0]["ISEXTERNAL"].ToString() == "False")
                     {
                         ExternalProfile.Value = "False";
                     }
@@ -2112,6 +2117,12 @@ namespace EvlaVia
                 string ActiveFileQueueID = GetSelectedFileQueueID();
 
                 dt = GetFileProfileProperties(ActiveFileQueueID);
+                if (dt == null)
+                {   // no profile: each file takes the panel's fields alone
+                    foreach (DataRow DR in ((System.Data.DataSet)ViewState["DSFiles"]).Tables["IMPORTFILES"].Rows)
+                        SetFileProfileProperties(DR["FILEQUEUEID"].ToString(), null, false);
+                    return;
+                }
 
                 using (ClsProfile objProfile = new ClsProfile())
                 {
@@ -2354,7 +2365,11 @@ namespace EvlaVia
                     foreach (System.Data.DataRow dr in ds.Tables["IMPORTFILES"].Rows)
                     {
                         if (!ds.Tables.Contains(dr["FILEQUEUEID"].ToString()))
+                        {
+                            if (dr["FILEQUEUEID"].ToString() == GetSelectedFileQueueID())
+                                SetFileProfileProperties(dr["FILEQUEUEID"].ToString(), null, true);   // it keeps the panel's fields
                             continue;   // a file going where no profile is set has no properties to check
+                        }
                         if (dr["FILEQUEUEID"].ToString() == GetSelectedFileQueueID())
                         {
                             System.Data.DataTable temp_dt = ((System.Data.DataSet)ViewState["DSFiles"]).Tables[dr["FILEQUEUEID"].ToString()];

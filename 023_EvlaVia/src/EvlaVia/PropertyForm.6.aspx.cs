@@ -358,6 +358,9 @@ namespace EvlaVia
                             values += value + "♠";
                         }
                         Exec(con, tran, file ? "DELETE FROM FILEPROPERTIES WHERE FILEID = @p0" : "DELETE FROM FOLDERPROPERTIES WHERE FOLDERID = @p0", FFID);
+                        string was = "";   // the file's profile before
+                        if (file)
+                            using (var cmd = new SqlCommand("SELECT PROFID FROM CONTAINER WHERE FILEID = @p0", con, tran)) { cmd.Parameters.AddWithValue("@p0", FFID); was = Convert.ToString(cmd.ExecuteScalar()).Trim(); }
                         using (var cmd = new SqlCommand("UPDATEFILEFOLDERPROPERTY", con, tran) { CommandType = CommandType.StoredProcedure })
                         {
                             cmd.Parameters.AddWithValue("@PROPERTYID", ids);
@@ -367,6 +370,14 @@ namespace EvlaVia
                             cmd.Parameters.AddWithValue("@USERID", clsAppSetting.ApplicationSetting.UserID);
                             cmd.ExecuteNonQuery();
                         }
+                        // a profile newly given to a file starts the workflows it triggers, as the Profile window does
+                        if (file && was != props.Rows[0]["PROFILEID"].ToString())
+                            using (var cmd = new SqlCommand("WF_WORKFLOWINITIATE_TRIGGER", con, tran) { CommandType = CommandType.StoredProcedure })
+                            {
+                                cmd.Parameters.AddWithValue("@PROFILEID", props.Rows[0]["PROFILEID"].ToString());
+                                cmd.Parameters.AddWithValue("@FILEID", FFID);
+                                cmd.ExecuteNonQuery();
+                            }
                     }
 
                     // security: the parent's or a template's id, or (own rights edited in the grid) the item's own template
