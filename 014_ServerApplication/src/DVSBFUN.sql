@@ -843,3 +843,44 @@ BEGIN
     RETURN @RESULT
 END
 GO
+-- ==== 023 EvlaVia, 015 tortaDex ====
+
+-- The items of a list separated by @SEP, trimmed, one a row; empty ones are left out (023's task alert mail: the
+-- documents of a new task).
+CREATE FUNCTION DBO.SPLIT (@LIST NVARCHAR(MAX), @SEP NVARCHAR(10))
+RETURNS @T TABLE (ITEM NVARCHAR(4000))
+AS
+BEGIN
+    DECLARE @P INT
+    SET @LIST = ISNULL(@LIST, '') + @SEP
+    SET @P = CHARINDEX(@SEP, @LIST)
+    WHILE @P > 0
+    BEGIN
+        IF @P > 1 INSERT INTO @T (ITEM) VALUES (LTRIM(RTRIM(SUBSTRING(@LIST, 1, @P - 1))))
+        SET @LIST = SUBSTRING(@LIST, @P + LEN(@SEP), LEN(@LIST))
+        SET @P = CHARINDEX(@SEP, @LIST)
+    END
+    RETURN
+END
+GO
+-- 023 EvlaVia (SignRequest/Success: a folder's download): the names and contents of the files in folder FOLDERID and
+-- in the folders below it; STATE 'N' leaves out the deleted ones (as ABSOLUTENAMEPATH's).
+CREATE FUNCTION DBO.GETSUBFILEFOLDERDATA (@FOLDERID VARCHAR(10), @STATE CHAR(1))
+RETURNS TABLE
+AS
+RETURN (SELECT C.FILENAME, C.DOCUMENT FROM CONTAINER C INNER JOIN FOLDERSTRUCTURE F ON F.FOLDERID = C.FOLDERID
+        WHERE C.FOLDERID IN (SELECT FID FROM DBO.GETSUBFOLDERSID(@FOLDERID))
+        AND (@STATE <> 'N' OR (C.FILEDELETEFLAG = 'N' AND F.FOLDERDELETEFLAG = 'N')))
+GO
+-- The suite's text of a key: the repository's root node (RN1) and the external users' root node (EXROOTNODE) as a new
+-- database names them (015's updates), and the body of the web's task alert mail (TASKEMAILALERT: {0} what happened,
+-- {1} who did it, {2} the task, {3} the date, {4} its documents); NULL for any other key.
+CREATE FUNCTION DBO.GETKEYTAG (@KEY VARCHAR(50))
+RETURNS NVARCHAR(MAX)
+AS
+BEGIN
+    RETURN CASE @KEY WHEN 'RN1' THEN 'Repository' WHEN 'EXROOTNODE' THEN 'Document Vault'
+        WHEN 'TASKEMAILALERT' THEN '<span style=''font-size:11.0pt;font-family:Calibri,sans-serif;color:black''><b>{0}</b><BR/>'
+            + 'By: {1}<BR/>Task: {2}<BR/>Date: {3}<BR/><BR/></span>{4}' END
+END
+GO
