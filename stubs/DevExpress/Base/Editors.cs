@@ -253,7 +253,9 @@ namespace DevExpress.XtraEditors
         {
             base.OnPropertiesChanged();
             if (buttons == null || box == null) return;
-            foreach (var b in buttons) { Controls.Remove(b); b.Dispose(); }
+            // a button that stands for the same EditorButton is kept (as on the real control, which draws its buttons): a press whose
+            // focus change refills the editor's list (a LostFocus elsewhere) goes on to its own button, not to a disposed one
+            var old = new List<Button>(buttons);
             buttons.Clear(); map.Clear();
             var p = Properties;
             if (p.TextEditStyle != TextEditStyles.Standard) { box.ReadOnly = true; if (!p.ReadOnly && !p.Appearance.Options.UseBackColor) box.BackColor = SystemColors.Window; }
@@ -262,17 +264,20 @@ namespace DevExpress.XtraEditors
                 var eb = p.Buttons[i];
                 if (!eb.Visible) continue;
                 var img = eb.ImageOptions.Image;
-                var b = new EditorButtonControl(eb) { Dock = eb.IsLeft ? DockStyle.Left : DockStyle.Right, Width = eb.Width > 0 ? eb.Width : (img != null ? img.Width + 6 : 18),
-                    Image = img, Enabled = eb.Enabled, TabStop = false, FlatStyle = FlatStyle.Flat, Margin = Padding.Empty, Padding = Padding.Empty };
+                var b = old.Find(c => ((EditorButtonControl)c).Button == eb) as EditorButtonControl;
+                bool kept = b != null; if (kept) old.Remove(b); else b = new EditorButtonControl(eb);
+                b.Dock = eb.IsLeft ? DockStyle.Left : DockStyle.Right; b.Width = eb.Width > 0 ? eb.Width : (img != null ? img.Width + 6 : 18);
+                b.Image = img; b.Enabled = eb.Enabled; b.TabStop = false; b.FlatStyle = FlatStyle.Flat; b.Margin = Padding.Empty; b.Padding = Padding.Empty; b.Text = "";
                 if (img == null && eb.Kind == ButtonPredefines.Glyph && eb.Caption.Length > 0) { b.Text = eb.Caption; b.Width = Math.Max(b.Width, TextRenderer.MeasureText(eb.Caption, Font).Width + 8); }
                 b.FlatAppearance.BorderSize = 1;
                 if (!string.IsNullOrEmpty(eb.ToolTip)) Look.Tip(b, eb.ToolTip);
                 b.Spin = this is BaseSpinEdit;
                 // As in the real editor, a press on its button puts the focus into the editor, and it is back there when a
                 // dialog the press opened has closed (its LostFocus comes when the user moves on); a popup it opened keeps the focus it took.
-                b.Click += (s, e) => { upperHalf = b.UpperHalf; if (box.CanFocus) box.Focus(); PerformClick(eb); if (box.CanFocus && !box.Focused && !(this is PopupBaseEdit p && p.IsPopupOpen && p.PopupWindow.ContainsFocus)) box.Focus(); };
-                buttons.Add(b); map[eb] = b; Controls.Add(b);
+                if (!kept) b.Click += (s, e) => { upperHalf = b.UpperHalf; if (box.CanFocus) box.Focus(); PerformClick(eb); if (box.CanFocus && !box.Focused && !(this is PopupBaseEdit p && p.IsPopupOpen && p.PopupWindow.ContainsFocus)) box.Focus(); };
+                buttons.Add(b); map[eb] = b; if (kept) b.SendToBack(); else Controls.Add(b);
             }
+            foreach (var b in old) { Controls.Remove(b); b.Dispose(); }
             if (box.Visible) box.BringToFront();
         }
         public void PerformClick(EditorButton button)
@@ -290,6 +295,7 @@ namespace DevExpress.XtraEditors
     internal sealed class EditorButtonControl : Button
     {
         readonly EditorButton button;
+        internal EditorButton Button => button;
         internal bool Spin, UpperHalf;
         public EditorButtonControl(EditorButton button) { this.button = button; }
         protected override void OnMouseDown(MouseEventArgs e) { UpperHalf = e.Y < Height / 2; base.OnMouseDown(e); }

@@ -71,7 +71,7 @@ namespace DevExpress.Skins
     public class SkinManager
     {
         public static SkinManager Default { get; } = new SkinManager();
-        public SkinContainerCollection Skins { get; } = new SkinContainerCollection { new SkinContainer("DevExpress Style") };
+        public SkinContainerCollection Skins { get; } = new SkinContainerCollection { new SkinContainer("DevExpress Style"), new SkinContainer("DevExpress Dark Style"), new SkinContainer("WXI") };
         public static void EnableFormSkins() { }
     }
     public static class CommonSkins

@@ -34,7 +34,9 @@ namespace DevExpress.XtraTreeList
         public bool EnableAppearanceOddRow { get; set; }
         public LineStyle TreeLineStyle { get; set; } = LineStyle.Percent50;
         public DrawFocusRectStyle FocusRectStyle { get; set; }
-        public DefaultNodeCheckBoxStyle CheckBoxStyle { get; set; }
+        internal TreeView Tree; DefaultNodeCheckBoxStyle checkBoxStyle;
+        // Check shows a check box before each node (the TreeView's own), which the node's Checked reads
+        public DefaultNodeCheckBoxStyle CheckBoxStyle { get => checkBoxStyle; set { checkBoxStyle = value; if (Tree != null) Tree.CheckBoxes = value == DefaultNodeCheckBoxStyle.Check; } }
         public TreeListBestFitNodes BestFitNodes { get; set; }
         public ShowFilterPanelMode ShowFilterPanelMode { get; set; }
     }
@@ -77,7 +79,7 @@ namespace DevExpress.XtraTreeList
         {
             Columns = new TreeListColumnCollection(this);
             Nodes = new TreeListNodes(this, null);
-            HideSelection = false; FullRowSelect = true;
+            HideSelection = false; FullRowSelect = true; OptionsView.Tree = this;
         }
         public new TreeListNodes Nodes { get; }
         public TreeListColumnCollection Columns { get; }
