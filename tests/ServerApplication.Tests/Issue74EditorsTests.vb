@@ -26,6 +26,8 @@ Public Class Issue74EditorsTests
     Public Sub TheProfileListOpensAfterAFolderIsPicked()
         Dim name As String = "e" & Guid.NewGuid.ToString("N").Substring(0, 8), folderId As String = "FP" & name.Substring(1, 8)
         SqlServerFixture.Scalar("INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME) VALUES (@p0,@p1)", folderId, name)
+        ' the profile Email of a new database (other tests empty the profiles)
+        If CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM PROFILE WHERE PROFILENAME='Email'")) = 0 Then SqlServerFixture.Scalar("INSERT INTO PROFILE (PROFILEID,PROFILENAME) VALUES ('PF0974','Email')")
         Dim f As frmServer = Open("frmServer_trvLeft_Node35")
         Dim shown As New List(Of String)
         Using b As New Boxes(DialogResult.Yes)
@@ -110,12 +112,16 @@ Public Class Issue74EditorsTests
                                            Click(d, "btnOk")
                                        End Sub)
             Click(f, "cmdNewWatchFolder")
+            Assert.Equal({"Subject", "To"}, ticked)
+            For Each index As String In ticked
+                Assert.Equal("v-" & index, SqlServerFixture.Scalar("SELECT W.PROPERTYVALUE FROM WATCHFOLDERPROPERTY W JOIN PROPERTIES P ON P.PROPERTYID = W.PROPERTYID " &
+                    "WHERE P.PROPERTYNAME=@p0 AND W.WFID = (SELECT WFID FROM WATCHFOLDER WHERE FOLDERNAME=@p1)", index, name))
+            Next
+            ' the watch folder is deleted again from its tab (the tab's other test counts its rows)
+            Dim gv As DevExpress.XtraGrid.Views.Grid.GridView = View(f, "gdSWF")
+            gv.FocusedRowHandle = Rows(gv, "FOLDERNAME").IndexOf(name)
+            Click(f, "cmdDelWatchFolder")
         End Using
-        Assert.Equal({"Subject", "To"}, ticked)
-        For Each index As String In ticked
-            Assert.Equal("v-" & index, SqlServerFixture.Scalar("SELECT W.PROPERTYVALUE FROM WATCHFOLDERPROPERTY W JOIN PROPERTIES P ON P.PROPERTYID = W.PROPERTYID " &
-                "WHERE P.PROPERTYNAME=@p0 AND W.WFID = (SELECT WFID FROM WATCHFOLDER WHERE FOLDERNAME=@p1)", index, name))
-        Next
         f.Dispose()
         ' The save restarted the jobs service (046); it is stopped again.
         Using jobs As New ServiceProcess.ServiceController("MelranexJobs")
