@@ -118,6 +118,13 @@ namespace DevExpress.XtraGrid
             if (keyData == Keys.Enter && (Parent as GridControl)?.MainViewCore is ColumnView v && v.ActiveEditor != null) return false;
             return base.ProcessDialogKey(keyData);
         }
+        // a click on a row's indicator focuses that row too, as on the real grid (the table only selects it)
+        protected override void OnMouseDown(MouseEventArgs e)
+        {
+            base.OnMouseDown(e);
+            var t = HitTest(e.X, e.Y); var col = CurrentCell?.ColumnIndex ?? Columns.GetFirstColumn(DataGridViewElementStates.Visible)?.Index;
+            if (e.Button == MouseButtons.Left && t.Type == DataGridViewHitTestType.RowHeader && t.RowIndex >= 0 && t.RowIndex != CurrentCell?.RowIndex && col != null) SetCurrentCellAddressCore(col.Value, t.RowIndex, true, false, false);
+        }
     }
 
     public class GridControlNavigator

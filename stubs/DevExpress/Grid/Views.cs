@@ -165,6 +165,7 @@ namespace DevExpress.XtraGrid.Views.Base
             set
             {
                 if (!IsMain) { lastFocused = value; return; }
+                if (newRow != null && !Same(GetRow(value), newRow)) EndNewRow();
                 var d = Dgv;
                 if (value >= d.Rows.Count) return;
                 if (value < 0) { try { d.CurrentCell = null; } catch (InvalidOperationException) { } var p = lastFocused; lastFocused = GridControl.InvalidRowHandle; if (p != lastFocused) FocusedRowChanged?.Invoke(this, new FocusedRowChangedEventArgs(p, lastFocused)); return; }
@@ -291,6 +292,8 @@ namespace DevExpress.XtraGrid.Views.Base
                 foreach (GridColumn c in Columns) if (!c.Visible) c.DgvColumn.DisplayIndex = d.Columns.Count - 1;
                 foreach (var c in Columns.Cast<GridColumn>().Where(c => c.Visible).OrderBy(c => c.VisibleIndex).Select((c, n) => new { c, n })) c.c.DgvColumn.DisplayIndex = c.n;
                 ApplyOptions(d);
+                // a list that lost rows without telling (a List(Of T)) keeps its binding manager, whose position may lie past its end
+                if (l != null && d.BindingContext?[l] is CurrencyManager cm && cm.Position >= l.Count) cm.Refresh();
                 d.DataSource = l;
                 Columns.Cast<GridColumn>().LastOrDefault(c => c.SortOrder != DevExpress.Data.ColumnSortOrder.None)?.ApplySort();
             }
@@ -312,7 +315,12 @@ namespace DevExpress.XtraGrid.Views.Base
         public bool UpdateCurrentRow() { PostEditor(); var o = GetRow(FocusedRowHandle) as IEditableObject; o?.EndEdit(); return true; }
         public void DeleteRow(int h) { var o = GetRow(h); if (o == null) return; if (o is DataRowView drv) drv.Delete(); else { list?.Remove(o); if (!(list is IBindingList)) RefreshData(); } }
         public void DeleteSelectedRows() { foreach (var o in GetSelectedRows().Select(GetRow).ToList()) { if (o is DataRowView drv) drv.Delete(); else list?.Remove(o); } }
-        public void AddNewRow() { if (list is IBindingList bl && bl.AllowNew) { bl.AddNew(); MoveLast(); } }
+        // The row AddNewRow adds is focused; it goes into the list when another row is focused or added, as on the real grid.
+        // The table then shows the list again: Mono's table keeps a blank row for it, and moving its current cell as the row
+        // goes in fails.
+        object newRow;
+        public void AddNewRow() { if (list is IBindingList bl && bl.AllowNew) { EndNewRow(); var o = bl.AddNew(); MoveLast(); newRow = o; } }
+        void EndNewRow() { var o = newRow as IEditableObject; newRow = null; if (o == null) return; o.EndEdit(); if (IsMain) GridControl.Rebind(); }
         public int LocateByValue(string fieldName, object value) => LocateByValue(0, Columns[fieldName] ?? new GridColumn { FieldName = fieldName }, value);
         public int LocateByValue(int startRowHandle, GridColumn column, object value)
         {
