@@ -704,6 +704,11 @@ Partial Class frmgdpict_scanner
         Me.popmnuOCRLang.ItemLinks.Add(Me.popbtnOCRGerman)
         Me.popmnuOCRLang.ItemLinks.Add(Me.popbtnOCRFranktur)
         Me.popmnuOCRLang.ItemLinks.Add(Me.popbtnOCREnglish)
+        ' the filing-location tree's menu (a right click on a cabinet or folder)
+        Me.PopupTrvFilingLoc.ItemLinks.Add(Me.tbtnFolderNew)
+        Me.PopupTrvFilingLoc.ItemLinks.Add(Me.tbtnFolderRename)
+        Me.PopupTrvFilingLoc.ItemLinks.Add(Me.tbtnFolderRefresh)
+        Me.PopupTrvFilingLoc.ItemLinks.Add(Me.tbtnFolderDelete)
         ' the OCR menu's languages, captioned with the names the OCR language check takes
         Me.popbtnOCRArabic.Caption = "ARABIC" : Me.popbtnOCRArabic.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check
         Me.popbtnOCRBulgarian.Caption = "BULGARIAN" : Me.popbtnOCRBulgarian.ButtonStyle = DevExpress.XtraBars.BarButtonStyle.Check

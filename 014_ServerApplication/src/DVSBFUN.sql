@@ -1,6 +1,109 @@
 -- Functions of the Melranex database. Run by setup (setupStatus.vb) after DVSBTABLE.sql.
 USE [DVSB]
 GO
+-- 055 OpenVault (a folder opened from Favorites, OnEnterDrawerFolder): the folder's place from its cabinet down as five
+-- '>'-separated lists, each '\'-separated: ids, names, SECURITYIDs, OWNERIDs and ICONIDs, e.g.
+-- 'FD00000001\FD00000002>Cabinet\Invoices>SE00000001\SE00000002>UR0001\UR0001>1\1'; NULL when it (or a folder above
+-- it) is missing, or deleted and STATE is 'N'.
+CREATE FUNCTION DBO.ABSOLUTESECURTYOWNERID (@ID VARCHAR(10), @STATE CHAR(1))
+RETURNS NVARCHAR(MAX)
+AS
+BEGIN
+    DECLARE @IDS NVARCHAR(MAX), @NAMES NVARCHAR(MAX), @SEIDS NVARCHAR(MAX), @OWNERS NVARCHAR(MAX), @ICONS NVARCHAR(MAX)
+    DECLARE @CUR VARCHAR(10), @NAME NVARCHAR(255), @SEID NVARCHAR(50), @OWNER NVARCHAR(50), @ICON NVARCHAR(50), @PARENT VARCHAR(10), @DEPTH INT
+    SET @IDS = ''
+    SET @NAMES = ''
+    SET @SEIDS = ''
+    SET @OWNERS = ''
+    SET @ICONS = ''
+    SET @CUR = @ID
+    SET @DEPTH = 0
+    WHILE @CUR IS NOT NULL AND @CUR <> '0' AND @DEPTH < 100
+    BEGIN
+        SET @NAME = NULL
+        SET @PARENT = NULL
+        SELECT @NAME = FOLDERNAME, @SEID = ISNULL(SECURITYID, ''), @OWNER = ISNULL(OWNERID, ''),
+            @ICON = ISNULL(CONVERT(NVARCHAR(50), ICONID), ''), @PARENT = FOLDERHEADER
+        FROM FOLDERSTRUCTURE WHERE FOLDERID = @CUR AND (@STATE <> 'N' OR FOLDERDELETEFLAG = 'N')
+        IF @NAME IS NULL RETURN NULL
+        SET @IDS = @CUR + CASE WHEN @DEPTH = 0 THEN '' ELSE '\' + @IDS END
+        SET @NAMES = @NAME + CASE WHEN @DEPTH = 0 THEN '' ELSE '\' + @NAMES END
+        SET @SEIDS = @SEID + CASE WHEN @DEPTH = 0 THEN '' ELSE '\' + @SEIDS END
+        SET @OWNERS = @OWNER + CASE WHEN @DEPTH = 0 THEN '' ELSE '\' + @OWNERS END
+        SET @ICONS = @ICON + CASE WHEN @DEPTH = 0 THEN '' ELSE '\' + @ICONS END
+        SET @CUR = @PARENT
+        SET @DEPTH = @DEPTH + 1
+    END
+    IF @IDS = '' RETURN NULL
+    RETURN @IDS + '>' + @NAMES + '>' + @SEIDS + '>' + @OWNERS + '>' + @ICONS
+END
+GO
+-- 013 SylaLin (the filing-location tree, Refresh_trvFillingLoc): 1 when the folder has a sub-folder not deleted, else 0.
+-- ID is a folder's id or a node's path of ids ('\FD00000001\FD00000002': its last id); 'DV', the tree's root, holds the
+-- cabinets.
+CREATE FUNCTION DBO.HASCHILD (@ID NVARCHAR(MAX))
+RETURNS BIT
+AS
+BEGIN
+    WHILE CHARINDEX('\', @ID) > 0 SET @ID = SUBSTRING(@ID, CHARINDEX('\', @ID) + 1, LEN(@ID))
+    IF @ID = 'DV' SET @ID = '0'
+    IF EXISTS (SELECT 1 FROM FOLDERSTRUCTURE WHERE ISNULL(FOLDERHEADER, '0') = @ID AND FOLDERDELETEFLAG = 'N') RETURN 1
+    RETURN 0
+END
+GO
+-- 056 ProfileProperty (the recent index values' names, SaveToRecentList): the names of the comma-separated user and group
+-- ids, comma-separated (a user's as the user/group index lists him: his full name, else his user name); '-1' when none
+-- of them is a user or group.
+CREATE FUNCTION DBO.WF_GETUSERNAMELIST (@IDS NVARCHAR(MAX))
+RETURNS NVARCHAR(MAX)
+AS
+BEGIN
+    DECLARE @RESULT NVARCHAR(MAX), @REST NVARCHAR(MAX), @ID NVARCHAR(255), @NAME NVARCHAR(255), @POS INT
+    SET @RESULT = ''
+    SET @REST = ISNULL(@IDS, '') + ','
+    WHILE LEN(@REST) > 0
+    BEGIN
+        SET @POS = CHARINDEX(',', @REST)
+        SET @ID = LTRIM(RTRIM(SUBSTRING(@REST, 1, @POS - 1)))
+        SET @REST = SUBSTRING(@REST, @POS + 1, LEN(@REST))
+        SET @NAME = NULL
+        SELECT @NAME = ISNULL(FULLNAME, USERNAME) FROM USERMASTER WHERE USERID = @ID
+        SELECT @NAME = GROUPNAME FROM GROUPMASTER WHERE GROUPID = @ID
+        IF @NAME IS NOT NULL
+        BEGIN
+            IF @RESULT = ''
+                SET @RESULT = @NAME
+            ELSE
+                SET @RESULT = @RESULT + ',' + @NAME
+        END
+    END
+    IF @RESULT = '' RETURN '-1'
+    RETURN @RESULT
+END
+GO
+-- 023 EvlaVia (Properties: a profile's mapped base location, ViewProfile), 056 and 015's updater: the folder at a name
+-- path from its cabinet down ('Cabinet\Folder\2024'); NULL when no folder is there.
+CREATE FUNCTION DBO.GETID_BYNAMEPATH (@PATH NVARCHAR(MAX))
+RETURNS VARCHAR(10)
+AS
+BEGIN
+    DECLARE @ID VARCHAR(10), @NAME NVARCHAR(MAX), @P INT
+    SET @PATH = ISNULL(@PATH, '')
+    WHILE LEFT(@PATH, 1) = '\' SET @PATH = SUBSTRING(@PATH, 2, LEN(@PATH))
+    WHILE RIGHT(@PATH, 1) = '\' SET @PATH = LEFT(@PATH, LEN(@PATH) - 1)
+    IF @PATH = '' RETURN NULL
+    SET @ID = '0'
+    SET @PATH = @PATH + '\'
+    WHILE LEN(@PATH) > 0 AND @ID IS NOT NULL
+    BEGIN
+        SET @P = CHARINDEX('\', @PATH)
+        SET @NAME = LEFT(@PATH, @P - 1)
+        SET @PATH = SUBSTRING(@PATH, @P + 1, LEN(@PATH))
+        SELECT @ID = MIN(FOLDERID) FROM FOLDERSTRUCTURE WHERE ISNULL(FOLDERHEADER, '0') = @ID AND FOLDERNAME = @NAME AND FOLDERDELETEFLAG = 'N'
+    END
+    RETURN @ID
+END
+GO
 -- ==== 001 JalraVex ====
 
 -- 1 when the address book already holds EMAIL for the user (or as a shared entry, when the new
