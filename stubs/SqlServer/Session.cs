@@ -225,7 +225,8 @@ namespace SqlServerStandIn
             if (TranCount == 0) throw new SqlError(3902, "The COMMIT TRANSACTION request has no corresponding BEGIN TRANSACTION.");
             if (--TranCount == 0) Exec("COMMIT");
         }
-        public void Rollback() { if (TranCount > 0) { TranCount = 0; Exec("ROLLBACK"); } }
+        // A routine created or dropped in the transaction is undone with it, as on SQL Server.
+        public void Rollback() { if (TranCount > 0) { TranCount = 0; Exec("ROLLBACK"); Catalog.Reload(Db, Conn); } }
 
         // ---- entry points ----
         public void ExecBatch(string sql, IResults r)
