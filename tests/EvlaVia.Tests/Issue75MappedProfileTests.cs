@@ -9,14 +9,14 @@ namespace EvlaVia.Tests
     {
         public Issue75MappedProfileTests(SiteFixture site) : base(site, hidden: true)
         {
-            if (Sql("SELECT COUNT(*) FROM PROFILE WHERE PROFILEID = 'PF0751'").ToString() == "0")
+            if (Sql("SELECT COUNT(*) FROM PROFILE WHERE PROFILEID = 'PF0781'").ToString() == "0")
                 foreach (string sql in new[] {
-                    "INSERT INTO PROFILE (PROFILEID, PROFILENAME, PROFILEDESC) VALUES ('PF0751', 'Matter', 'Matters'), ('PF0752', 'Note', 'Notes')",
-                    "INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE) VALUES ('PR0751', 'Client', 'Text'), ('PR0752', 'Topic', 'Text')",
-                    "INSERT INTO PROFILEPROPERTIES (PROFILEID, PROPERTYID, ORDERNO, SEQUENCE) VALUES ('PF0751', 'PR0751', 1, 1), ('PF0752', 'PR0752', 1, 1)",
-                    "INSERT INTO PROFILEPROPMAPPING (MAPID, PROFILEID, MAPPEDTO, FORMAT, FORMATNAME, LOCKED) VALUES (751, 'PF0751', 'BASLOC', 'FD00000751\\FD00000752', 'Matters\\Clients', 1), (752, 'PF0751', 'DYNLOC', 'PR0751', '<<Client>>', 1)",
-                    "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, OWNERID, ICONID, FOLDERDELETEFLAG) VALUES ('FD00000751', 'Matters', NULL, 'UR0001', 1, 'N'), ('FD00000752', 'Clients', 'FD00000751', 'UR0001', 1, 'N'), ('FD00000753', 'Acme', 'FD00000752', 'UR0001', 1, 'N')",
-                    "INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, PROFID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000751', 'brief75.txt', 'FD00000751', 'PF0752', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x68656C6C6F, 'N')" })
+                    "INSERT INTO PROFILE (PROFILEID, PROFILENAME, PROFILEDESC) VALUES ('PF0781', 'Matter', 'Matters'), ('PF0782', 'Note', 'Notes')",
+                    "INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE) VALUES ('PR0781', 'Client', 'Text'), ('PR0782', 'Topic', 'Text')",
+                    "INSERT INTO PROFILEPROPERTIES (PROFILEID, PROPERTYID, ORDERNO, SEQUENCE) VALUES ('PF0781', 'PR0781', 1, 1), ('PF0782', 'PR0782', 1, 1)",
+                    "INSERT INTO PROFILEPROPMAPPING (MAPID, PROFILEID, MAPPEDTO, FORMAT, FORMATNAME, LOCKED) VALUES (781, 'PF0781', 'BASLOC', 'FD00000781\\FD00000782', 'Matters\\Clients', 1), (782, 'PF0781', 'DYNLOC', 'PR0781', '<<Client>>', 1)",
+                    "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, OWNERID, ICONID, FOLDERDELETEFLAG) VALUES ('FD00000781', 'Matters', NULL, 'UR0001', 1, 'N'), ('FD00000782', 'Clients', 'FD00000781', 'UR0001', 1, 'N'), ('FD00000783', 'Acme', 'FD00000782', 'UR0001', 1, 'N')",
+                    "INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, PROFID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000781', 'brief75.txt', 'FD00000781', 'PF0782', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x68656C6C6F, 'N')" })
                     Sql(sql);
         }
 
@@ -26,11 +26,11 @@ namespace EvlaVia.Tests
         public void PropertiesFileTheDocumentUnderItsMappedFolder()
         {
             LoginToExplorer();
-            const string url = "ViewProfile.aspx?FID=FL00000751";
+            const string url = "ViewProfile.aspx?FID=FL00000781";
             string form = Post(url, Get(url), "PnlProfile_BtnEditProfile.x", "1", "PnlProfile_BtnEditProfile.y", "1");
-            form = Post(url, form, "__EVENTTARGET", "DDLProfiles", "DDLProfiles", "PF0751");
-            Post(url, form, "DDLProfiles", "PF0751", "GrdEditProfileProps$ctl01$TxtPropValue", "Acme", "PnlProfile_BtnSaveProfile.x", "1", "PnlProfile_BtnSaveProfile.y", "1");
-            Assert.Equal("FD00000753", Sql("SELECT FOLDERID FROM CONTAINER WHERE FILEID = 'FL00000751'"));
+            form = Post(url, form, "__EVENTTARGET", "DDLProfiles", "DDLProfiles", "PF0781");
+            Post(url, form, "DDLProfiles", "PF0781", "GrdEditProfileProps$ctl01$TxtPropValue", "Acme", "PnlProfile_BtnSaveProfile.x", "1", "PnlProfile_BtnSaveProfile.y", "1");
+            Assert.Equal("FD00000783", Sql("SELECT FOLDERID FROM CONTAINER WHERE FILEID = 'FL00000781'"));
             Assert.Equal("1", Sql("SELECT COUNT(*) FROM FOLDERSTRUCTURE WHERE FOLDERNAME = 'Acme'").ToString());
         }
     }
