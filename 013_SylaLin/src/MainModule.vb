@@ -15,9 +15,10 @@ Partial Public Module MainModule
     Public dsSecurityRight As DataSet
     ''' <summary>The client's name for the scanning station's messages.</summary>
     Public Const MELRANEX_IDENTITY_SB As String = "MELRANEX_IDENTITY_SMB_V5.7"
-    ' State of a delete through clsDeleteFileFolders, read by the scanner window afterwards.
+    ' State of a delete through clsDeleteFileFolders, read by the scanner window afterwards (blnGlbCheckRights: False
+    ' once DELETEFILEFOLDER refused the right, until A128 has told it).
     Public blnDeleteFailed As Boolean
-    Public blnGlbCheckRights As Boolean
+    Public blnGlbCheckRights As Boolean = True
     Public ExistMessage As Boolean
     Public objProg As Object
     Public blnIsSpellCheckEnabled As Boolean
