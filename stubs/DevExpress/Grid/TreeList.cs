@@ -230,6 +230,8 @@ namespace DevExpress.XtraTreeList
         {
             base.OnBeforeExpand(e); var n = Wrap(e.Node); if (n == null) return;
             var a = new BeforeExpandEventArgs(n); BeforeExpand?.Invoke(this, a); e.Cancel = !a.CanExpand;
+            // A node marked HasChildren whose expand loaded none shows no empty row, as on the real tree list.
+            if (n.Nodes.Count == 0 && e.Node.Nodes.Count == 1 && e.Node.Nodes[0].Tag == TreeListNode.Placeholder) e.Node.Nodes.RemoveAt(0);
         }
         protected override void OnAfterCollapse(TreeViewEventArgs e) { base.OnAfterCollapse(e); var n = Wrap(e.Node); if (n != null) AfterCollapse?.Invoke(this, new NodeEventArgs(n)); }
         protected override void OnMouseDown(MouseEventArgs e) { var n = GetNodeAt(e.X, e.Y); if (n != null && (e.Button == MouseButtons.Right || e.Button == MouseButtons.Left)) SelectedNode = n; base.OnMouseDown(e); }
