@@ -118,12 +118,27 @@ namespace DevExpress.XtraGrid
             if (keyData == Keys.Enter && (Parent as GridControl)?.MainViewCore is ColumnView v && v.ActiveEditor != null) return false;
             return base.ProcessDialogKey(keyData);
         }
+        // the keys held with a press (MK_SHIFT, MK_CONTROL), which come with its message
+        Keys held;
+        protected override void WndProc(ref Message m)
+        {
+            if (m.Msg != 0x201) { base.WndProc(ref m); return; }
+            held = ((m.WParam.ToInt64() & 4) != 0 ? Keys.Shift : Keys.None) | ((m.WParam.ToInt64() & 8) != 0 ? Keys.Control : Keys.None);
+            base.WndProc(ref m); held = Keys.None;
+        }
         // a click on a row's indicator focuses that row too, as on the real grid (the table only selects it)
         protected override void OnMouseDown(MouseEventArgs e)
         {
+            var was = SelectedRows.Cast<DataGridViewRow>().Select(r => r.Index).ToList(); int from = CurrentCell?.RowIndex ?? -1;
             base.OnMouseDown(e);
             var t = HitTest(e.X, e.Y); var col = CurrentCell?.ColumnIndex ?? Columns.GetFirstColumn(DataGridViewElementStates.Visible)?.Index;
             if (e.Button == MouseButtons.Left && t.Type == DataGridViewHitTestType.RowHeader && t.RowIndex >= 0 && t.RowIndex != CurrentCell?.RowIndex && col != null) SetCurrentCellAddressCore(col.Value, t.RowIndex, true, false, false);
+            // with multiple selection a Ctrl-click adds the row to the selection or takes it out, a Shift-click selects the rows from
+            // the focused one to it, as on the real grid (Mono's table keeps the clicked row alone)
+            if (!MultiSelect || held == Keys.None || e.Button != MouseButtons.Left || t.RowIndex < 0 || t.Type != DataGridViewHitTestType.Cell && t.Type != DataGridViewHitTestType.RowHeader) return;
+            if (held.HasFlag(Keys.Shift) && from >= 0) was = Enumerable.Range(Math.Min(from, t.RowIndex), Math.Abs(from - t.RowIndex) + 1).ToList();
+            else if (!was.Remove(t.RowIndex)) was.Add(t.RowIndex);
+            ClearSelection(); foreach (var i in was) Rows[i].Selected = true;
         }
     }
 

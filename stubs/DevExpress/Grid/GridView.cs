@@ -241,12 +241,12 @@ namespace DevExpress.XtraGrid.Views.Grid
                 var c = new RowCellCustomDrawEventArgs(e.Graphics, e.CellBounds, a, e.RowIndex, col, GetRowCellValue(e.RowIndex, col), Convert.ToString(e.FormattedValue));
                 CustomDrawCell(this, c);
                 if (c.Handled) e.Handled = true;
-                else if (c.DisplayText != Convert.ToString(e.FormattedValue) || a.BackColor != e.CellStyle.BackColor || a.ForeColor != e.CellStyle.ForeColor)
+                else if (c.DisplayText != Convert.ToString(e.FormattedValue) || a.BackColor != e.CellStyle.BackColor || a.ForeColor != e.CellStyle.ForeColor || a.Font != e.CellStyle.Font)
                 {
                     bool sel = (e.State & DataGridViewElementStates.Selected) != 0;
                     using (var b = new SolidBrush(sel ? e.CellStyle.SelectionBackColor : a.BackColor)) e.Graphics.FillRectangle(b, e.CellBounds);
                     e.Paint(e.CellBounds, DataGridViewPaintParts.Border);
-                    if (d.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn) e.Paint(e.CellBounds, DataGridViewPaintParts.ContentForeground);
+                    if (d.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn || d.Columns[e.ColumnIndex] is DataGridViewImageColumn) e.Paint(e.CellBounds, DataGridViewPaintParts.ContentForeground);
                     else TextRenderer.DrawText(e.Graphics, c.DisplayText, a.Font, e.CellBounds, sel ? e.CellStyle.SelectionForeColor : a.ForeColor, TextFormatFlags.VerticalCenter | TextFormatFlags.Left | TextFormatFlags.EndEllipsis);
                     e.Handled = true;
                 }

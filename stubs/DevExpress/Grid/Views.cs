@@ -287,10 +287,9 @@ namespace DevExpress.XtraGrid.Views.Base
             try
             {
                 d.DataSource = null; d.Columns.Clear();
-                foreach (GridColumn c in Columns) d.Columns.Add(c.MakeDgvColumn(l));
-                // a hidden column goes after the shown ones, as one hidden after the binding does
-                foreach (GridColumn c in Columns) if (!c.Visible) c.DgvColumn.DisplayIndex = d.Columns.Count - 1;
-                foreach (var c in Columns.Cast<GridColumn>().Where(c => c.Visible).OrderBy(c => c.VisibleIndex).Select((c, n) => new { c, n })) c.c.DgvColumn.DisplayIndex = c.n;
+                // the table's columns go in the order shown, the hidden ones after them: Mono's table scrolls a clicked cell into
+                // view by the widths of the columns before it, and moving a column's display index puts hidden ones among them
+                foreach (GridColumn c in Columns.Cast<GridColumn>().OrderBy(c => c.Visible ? c.VisibleIndex : int.MaxValue)) d.Columns.Add(c.MakeDgvColumn(l));
                 ApplyOptions(d);
                 // a list that lost rows without telling (a List(Of T)) keeps its binding manager, whose position may lie past its end
                 if (l != null && d.BindingContext?[l] is CurrencyManager cm && cm.Position >= l.Count) cm.Refresh();

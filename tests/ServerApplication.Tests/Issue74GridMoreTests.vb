@@ -1,0 +1,92 @@
+Imports DevExpress.XtraEditors
+Imports DevExpress.XtraGrid.Views.Grid
+Imports Server_Application
+
+' Issue 74, more of the grid: the watch folder wizard's index rows as values are typed into them, and rows picked with
+' Ctrl and Shift in the profile dialog, as the Server Manager opens them.
+<Collection("db")>
+Public Class Issue74GridMoreTests
+    Public Sub New(fx As SqlServerFixture)
+        Connect(fx)
+    End Sub
+
+    Private Shared Sub Raise(ByVal c As Control, ByVal ev As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(ev, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
+        Application.DoEvents()
+    End Sub
+
+    ' Watch folder wizard, Add, two indexes ticked, OK, a value typed into each row's Value cell and Enter: the Index
+    ' column stays in view (the table is not scrolled past it).
+    <Fact>
+    Public Sub TheIndexColumnStaysAsValuesAreTyped()
+        Dim source As String = Path.Combine(Path.GetTempPath(), "w" & Guid.NewGuid.ToString("N").Substring(0, 8))
+        Directory.CreateDirectory(source)
+        Dim f As frmServer = Open("frmServer_trvLeft_Node9")
+        Dim shown As New List(Of String)
+        Using b As New Boxes(Sub(d)
+                                 Boxes.Find(Of TextEdit)(d, "txtName").Text = Path.GetFileName(source)
+                                 Boxes.Find(Of TextEdit)(d, "txtwatchfolderpath").Text = source
+                                 Boxes.Find(Of RadioGroup)(d, "RbtnDestOpt").SelectedIndex = 0
+                                 Click(d, "btnNext")
+                                 Click(d, "btnAdd")
+                                 Dim gv As GridView = View(d, "grdProperty")
+                                 Dim gd As DataGridView = Boxes.Find(Of DevExpress.XtraGrid.GridControl)(d, "grdProperty").Controls.OfType(Of DataGridView)().First
+                                 For i As Integer = 0 To gv.RowCount - 1
+                                     ClickCell(gv.GridControl, i, "PROPERTYVALUE")
+                                     gv.ActiveEditor.Text = "v" & i
+                                     Raise(gv.ActiveEditor, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+                                 Next
+                                 shown.Add("scrolled " & gd.HorizontalScrollingOffset)
+                                 shown.AddRange(gd.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Select(Function(c) c.DataPropertyName & "=" & String.Join(",", Rows(gv, c.DataPropertyName))))
+                                 d.Close()
+                             End Sub, DialogResult.Yes)
+            b.On(Of frmPropertySelect)(Sub(d)
+                                           For Each n As TreeNode In Boxes.Find(Of TreeView)(d, "trvProperty").Nodes.Cast(Of TreeNode).Where(Function(x) x.Text = "Subject" OrElse x.Text = "To")
+                                               n.Checked = True
+                                           Next
+                                           Click(d, "btnOk")
+                                       End Sub)
+            Click(f, "cmdNewWatchFolder")
+        End Using
+        f.Dispose()
+        Assert.Equal({"scrolled 0", "PROPERTYNAME=Subject,To", "PROPERTYVALUE=v0,v1"}, shown)
+    End Sub
+
+    ' A press on a row with Ctrl or Shift held, as the system sends it (MK_CONTROL 8, MK_SHIFT 4 with the button's message).
+    Private Shared Sub Press(ByVal gd As DevExpress.XtraGrid.GridControl, ByVal row As Integer, ByVal keys As Integer)
+        Dim d As DataGridView = gd.Controls.OfType(Of DataGridView)().First
+        Dim r As System.Drawing.Rectangle = d.GetCellDisplayRectangle(d.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.Visible).Index, row, False)
+        For Each msg As Integer In {&H201, &H202}
+            d.GetType().GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(d, {Message.Create(d.Handle, msg, New IntPtr(keys Or If(msg = &H201, 1, 0)), New IntPtr((r.Y + r.Height \ 2) << 16 Or (r.X + r.Width \ 2)))})
+        Next
+        Application.DoEvents()
+    End Sub
+
+    ' Profile dialog: a click on an available index and a Ctrl-click on another, Add: both are assigned; a click on the
+    ' first assigned and a Shift-click on the second, Remove: both go back.
+    <Fact>
+    Public Sub CtrlAndShiftClicksSelectTwoIndexes()
+        Dim f As frmServer = Open("frmServer_trvLeft_Node7")
+        Dim before As List(Of String) = Nothing, assigned As List(Of String) = Nothing, after As List(Of String) = Nothing, picked As New List(Of String)
+        Using b As New Boxes()
+            b.On(Of frmAddProfile)(Sub(d)
+                                       Dim avail As GridView = View(d, "gdAvailProp"), assg As GridView = View(d, "gdAssgProp")
+                                       before = Rows(avail, "PROPERTYNAME")
+                                       picked.AddRange({before(0), before(2)})
+                                       ClickCell(avail.GridControl, 0, "PROPERTYNAME")
+                                       Press(avail.GridControl, 2, 8)
+                                       Click(d, "cmdAdd")
+                                       assigned = Rows(assg, "PROPERTY NAME")
+                                       ClickCell(assg.GridControl, 0, "PROPERTY NAME")
+                                       Press(assg.GridControl, 1, 4)
+                                       Click(d, "cmdRemove")
+                                       after = Rows(avail, "PROPERTYNAME")
+                                       d.Close()
+                                   End Sub)
+            Click(f, "cmdAddProf")
+        End Using
+        f.Dispose()
+        Assert.Equal(picked, assigned)
+        Assert.Equal(before, after)
+    End Sub
+End Class
