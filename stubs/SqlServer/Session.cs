@@ -223,10 +223,11 @@ namespace SqlServerStandIn
         public void Commit()
         {
             if (TranCount == 0) throw new SqlError(3902, "The COMMIT TRANSACTION request has no corresponding BEGIN TRANSACTION.");
-            if (--TranCount == 0) Exec("COMMIT");
+            if (--TranCount == 0) { Exec("COMMIT"); routinesInTran = false; }
         }
-        // A routine created or dropped in the transaction is undone with it, as on SQL Server.
-        public void Rollback() { if (TranCount > 0) { TranCount = 0; Exec("ROLLBACK"); Catalog.Reload(Db, Conn); } }
+        // A routine created or dropped in the transaction is undone with it, as on SQL Server (the catalog is read again only then).
+        bool routinesInTran;
+        public void Rollback() { if (TranCount > 0) { TranCount = 0; Exec("ROLLBACK"); if (routinesInTran) Catalog.Reload(Db, Conn); routinesInTran = false; } }
 
         // ---- entry points ----
         public void ExecBatch(string sql, IResults r)
@@ -635,7 +636,7 @@ namespace SqlServerStandIn
                     cmd.Parameters.AddWithValue("$n", rt.Name); cmd.Parameters.AddWithValue("$t", rt.Kind); cmd.Parameters.AddWithValue("$d", text);
                     cmd.ExecuteNonQuery();
                 }
-                cat.R[rt.Name] = rt; cat.Version++;
+                cat.R[rt.Name] = rt; cat.Version++; routinesInTran |= TranCount > 0;
             }
             SyncCatalog();
         }
@@ -645,7 +646,7 @@ namespace SqlServerStandIn
             lock (cat.R)
             {
                 using (var cmd = Conn.CreateCommand()) { cmd.CommandText = "DELETE FROM __tsql_objects WHERE name = $n"; cmd.Parameters.AddWithValue("$n", name); cmd.ExecuteNonQuery(); }
-                cat.R.Remove(name); cat.Version++;
+                cat.R.Remove(name); cat.Version++; routinesInTran |= TranCount > 0;
             }
         }
 
