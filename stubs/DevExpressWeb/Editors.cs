@@ -151,10 +151,18 @@ namespace DevExpress.Web
         public decimal MinValue { get; set; }
         public decimal MaxValue { get; set; }
         public decimal Number { get { return Value == null ? 0 : Convert.ToDecimal(Value, CultureInfo.InvariantCulture); } set { Value = value; } }
+        // as DevExpress's number editor: a key that makes no number is not taken as it is typed, and a posted text that
+        // is no number leaves the value as it was (an emptied editor has none)
         protected override void SetPostedText(string text)
         {
             decimal d;
-            Value = decimal.TryParse(text, NumberStyles.Any, CultureInfo.InvariantCulture, out d) ? (object)d : null;
+            if (string.IsNullOrWhiteSpace(text)) Value = null;
+            else if (decimal.TryParse(text, NumberStyles.Any, CultureInfo.InvariantCulture, out d)) Value = d;
+        }
+        protected override void AddAttributesToRender(HtmlTextWriter writer)
+        {
+            writer.AddAttribute("onbeforeinput", "return !event.data || /^[0-9.-]*$/.test(event.data);");
+            base.AddAttributesToRender(writer);
         }
     }
 
