@@ -67,7 +67,7 @@
               <Columns>
                 <dx:GridViewDataTextColumn FieldName="ICON" Caption=" " /><dx:GridViewDataTextColumn FieldName="FILENAME" Caption="File" />
                 <dx:GridViewDataTextColumn FieldName="FILEQUEUEID" Caption=" "><DataItemTemplate>
-                  <asp:ImageButton ID="BtnRemove" runat="server" ImageUrl="images/delete.png" AlternateText="Remove" CommandName='<%# Eval("FILEQUEUEID") %>' OnClick="BtnRemove_Click" />
+                  <asp:ImageButton ID="BtnRemove" runat="server" ImageUrl="images/delete.png" AlternateText="Remove" ToolTip="Remove" CommandName='<%# Eval("FILEQUEUEID") %>' OnClick="BtnRemove_Click" />
                 </DataItemTemplate></dx:GridViewDataTextColumn>
               </Columns>
             </dx:ASPxGridView>

@@ -15,7 +15,7 @@
       <asp:UpdatePanel ID="UPDocNotes" runat="server" UpdateMode="Conditional"><ContentTemplate>
         <asp:Label ID="Label2" runat="server" Text="Notes" />
         <asp:HiddenField ID="PnlNotes_TxtFFID" runat="server" />
-        <asp:ImageButton ID="PnlNotes_BtnEditNotes" runat="server" ImageUrl="images/edit.png" AlternateText="Edit notes" OnClientClick="return EditNotes();" />
+        <asp:ImageButton ID="PnlNotes_BtnEditNotes" runat="server" ImageUrl="images/edit.png" AlternateText="Edit notes" ToolTip="Edit notes" OnClientClick="return EditNotes();" />
         <asp:Label ID="PnlNotes_LblDocNotes" runat="server" />
       </ContentTemplate></asp:UpdatePanel>
   </dx:ASPxRoundPanel>

@@ -23,8 +23,8 @@
         <asp:ImageButton ID="PnlTasks_BtnNewTask" runat="server" ImageUrl="images/Task/Personal_Task.png" ToolTip="New task" OnClientClick="OpenTask('P', ''); return false;" />
         <asp:ImageButton ID="PnlTasks_BtnEditTask" runat="server" ImageUrl="images/Task/task_out.png" ToolTip="Edit task" />
         <asp:ImageButton ID="PnlTasks_BtnDeleteTask" runat="server" ImageUrl="images/Task/delete.png" ToolTip="Delete task" OnClick="PnlTasks_BtnDeleteTask_Click" />
-        <asp:ImageButton ID="PnlTasks_BtnPriority" runat="server" ImageUrl="images/Task/Task_priority.png" OnCommand="PnlTasks_BtnPriority_Command" />
-        <asp:ImageButton ID="PnlTasks_BtnMark" runat="server" ImageUrl="images/Task/task_done.png" OnCommand="PnlTasks_BtnMark_Command" />
+        <asp:ImageButton ID="PnlTasks_BtnPriority" runat="server" ImageUrl="images/Task/Task_priority.png" ToolTip="Priority" OnCommand="PnlTasks_BtnPriority_Command" />
+        <asp:ImageButton ID="PnlTasks_BtnMark" runat="server" ImageUrl="images/Task/task_done.png" ToolTip="Done" OnCommand="PnlTasks_BtnMark_Command" />
         <dx:ASPxGridView ID="GrdDocumentTasks" runat="server" KeyFieldName="TASKID" AutoGenerateColumns="false"><Columns>
           <dx:GridViewDataImageColumn FieldName="ICON" Caption=" " />
           <dx:GridViewDataTextColumn FieldName="TASKTITLE" Caption="Task" />

@@ -28,9 +28,9 @@
   <dx:ASPxLabel ID="lblProfile1" runat="server" Text="Profile" />
   <dx:ASPxLabel ID="PnlProfile_LblProfile" runat="server" />
   <dx:ASPxComboBox ID="DDLProfiles" runat="server" AutoPostBack="true" OnSelectedIndexChanged="DDLProfiles_SelectedIndexChanged" />
-  <asp:ImageButton ID="PnlProfile_BtnEditProfile" runat="server" ImageUrl="~/images/blank.png" AlternateText="Edit" OnClick="PnlProfile_BtnEditProfile_Click" />
-  <asp:ImageButton ID="PnlProfile_BtnSaveProfile" runat="server" ImageUrl="~/images/blank.png" AlternateText="Save" OnClick="PnlProfile_BtnSaveProfile_Click" />
-  <asp:ImageButton ID="PnlProfile_BtnCancelProfile" runat="server" ImageUrl="~/images/blank.png" AlternateText="Cancel" OnClick="PnlProfile_BtnCancelProfile_Click" />
+  <asp:ImageButton ID="PnlProfile_BtnEditProfile" runat="server" ImageUrl="~/images/blank.png" AlternateText="Edit" ToolTip="Edit" OnClick="PnlProfile_BtnEditProfile_Click" />
+  <asp:ImageButton ID="PnlProfile_BtnSaveProfile" runat="server" ImageUrl="~/images/blank.png" AlternateText="Save" ToolTip="Save" OnClick="PnlProfile_BtnSaveProfile_Click" />
+  <asp:ImageButton ID="PnlProfile_BtnCancelProfile" runat="server" ImageUrl="~/images/blank.png" AlternateText="Cancel" ToolTip="Cancel" OnClick="PnlProfile_BtnCancelProfile_Click" />
   <asp:HiddenField ID="PnlProfile_HdnFileFolderID" runat="server" />
   <asp:HiddenField ID="UpdateGrid" runat="server" />
   <asp:HiddenField ID="ExternalProfile" runat="server" Value="False" />
@@ -48,10 +48,10 @@
                   <dx:ASPxSpinEdit ID="SpnPropValue" runat="server" Visible="false" />
                 </ItemTemplate></asp:TemplateField>
                 <asp:TemplateField><ItemTemplate>
-                  <asp:ImageButton ID="BtnAddProfileProperty" runat="server" ImageUrl="~/images/blank.png" AlternateText="+" OnClick="BtnAddProfileProperty_Click" />
-                  <asp:ImageButton ID="BtnRemoveProfileProperty" runat="server" ImageUrl="~/images/blank.png" AlternateText="-" Visible="false" OnClick="BtnRemoveProfileProperty_Click" />
-                  <asp:ImageButton ID="btnUniqueVal" runat="server" ImageUrl="~/images/blank.png" AlternateText="unique" />
-                  <asp:ImageButton ID="BtnRequiredProfileProperty" runat="server" ImageUrl="~/images/blank.png" AlternateText="required" />
+                  <asp:ImageButton ID="BtnAddProfileProperty" runat="server" ImageUrl="~/images/blank.png" AlternateText="+" ToolTip="Add a value" OnClick="BtnAddProfileProperty_Click" />
+                  <asp:ImageButton ID="BtnRemoveProfileProperty" runat="server" ImageUrl="~/images/blank.png" AlternateText="-" ToolTip="Remove this value" Visible="false" OnClick="BtnRemoveProfileProperty_Click" />
+                  <asp:ImageButton ID="btnUniqueVal" runat="server" ImageUrl="~/images/blank.png" AlternateText="unique" ToolTip="Unique value" />
+                  <asp:ImageButton ID="BtnRequiredProfileProperty" runat="server" ImageUrl="~/images/blank.png" AlternateText="required" ToolTip="Required" />
                 <a href="#" onclick="window.open('AddStaticValue.aspx?PRID=<%# "v_" + Eval("KEY") + "_" + Eval("PROPERTYID") %>', 'AddStaticValue', 'width=420,height=200'); return false;">add value</a>
                 </ItemTemplate></asp:TemplateField>
               </Columns>

@@ -587,6 +587,12 @@ namespace DevExpress.Web
             writer.AddAttribute(HtmlTextWriterAttribute.Type, AutoPostBack && UseSubmitBehavior ? "submit" : "button");
             writer.AddAttribute(HtmlTextWriterAttribute.Name, UniqueID);
             writer.AddAttribute(HtmlTextWriterAttribute.Value, Text ?? "");
+            // a button with only an image shows it at an icon's size (its ToolTip names it)
+            if (string.IsNullOrEmpty(Text) && !string.IsNullOrEmpty(ImageUrl))
+            {
+                writer.AddStyleAttribute(HtmlTextWriterStyle.Width, "22px"); writer.AddStyleAttribute(HtmlTextWriterStyle.Height, "22px");
+                writer.AddStyleAttribute("background", "url('" + ResolveClientUrl(ImageUrl) + "') center no-repeat");
+            }
             string click = ClientSideEvents.Click;
             if (!string.IsNullOrEmpty(click)) writer.AddAttribute(HtmlTextWriterAttribute.Onclick, "(" + click + ")(window['" + (ClientInstanceName ?? ClientID) + "'] || this, {processOnServer: " + (AutoPostBack ? "true" : "false") + "});");
             base.AddAttributesToRender(writer);

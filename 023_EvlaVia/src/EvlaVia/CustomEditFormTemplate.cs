@@ -52,6 +52,7 @@ namespace EvlaVia {
 			ASPxButton button = new ASPxButton();
 			button.ID = "UpdateButton";
 			button.ImageUrl = "images/Search/SAVE.png";
+			button.ToolTip = "Update";
 			button.AutoPostBack = false;
 			button.ClientSideEvents.Click = "UpdateButton_Click";
 			return button;
@@ -60,6 +61,7 @@ namespace EvlaVia {
 			ASPxButton button = new ASPxButton();
 			button.ID = "CancelButton";
 			button.ImageUrl = "images/Misc/Delete.png";
+			button.ToolTip = "Cancel";
 			button.AutoPostBack = false;
 			button.ClientSideEvents.Click = "CancelButton_Click";
 			return button;
