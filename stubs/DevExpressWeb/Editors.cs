@@ -151,10 +151,18 @@ namespace DevExpress.Web
         public decimal MinValue { get; set; }
         public decimal MaxValue { get; set; }
         public decimal Number { get { return Value == null ? 0 : Convert.ToDecimal(Value, CultureInfo.InvariantCulture); } set { Value = value; } }
+        // as DevExpress's number editor: a key that makes no number is not taken as it is typed, and a posted text that
+        // is no number leaves the value as it was (an emptied editor has none)
         protected override void SetPostedText(string text)
         {
             decimal d;
-            Value = decimal.TryParse(text, NumberStyles.Any, CultureInfo.InvariantCulture, out d) ? (object)d : null;
+            if (string.IsNullOrWhiteSpace(text)) Value = null;
+            else if (decimal.TryParse(text, NumberStyles.Any, CultureInfo.InvariantCulture, out d)) Value = d;
+        }
+        protected override void AddAttributesToRender(HtmlTextWriter writer)
+        {
+            writer.AddAttribute("onbeforeinput", "return !event.data || /^[0-9.-]*$/.test(event.data);");
+            base.AddAttributesToRender(writer);
         }
     }
 
@@ -579,6 +587,12 @@ namespace DevExpress.Web
             writer.AddAttribute(HtmlTextWriterAttribute.Type, AutoPostBack && UseSubmitBehavior ? "submit" : "button");
             writer.AddAttribute(HtmlTextWriterAttribute.Name, UniqueID);
             writer.AddAttribute(HtmlTextWriterAttribute.Value, Text ?? "");
+            // a button with only an image shows it at an icon's size (its ToolTip names it)
+            if (string.IsNullOrEmpty(Text) && !string.IsNullOrEmpty(ImageUrl))
+            {
+                writer.AddStyleAttribute(HtmlTextWriterStyle.Width, "22px"); writer.AddStyleAttribute(HtmlTextWriterStyle.Height, "22px");
+                writer.AddStyleAttribute("background", "url('" + ResolveClientUrl(ImageUrl) + "') center no-repeat");
+            }
             string click = ClientSideEvents.Click;
             if (!string.IsNullOrEmpty(click)) writer.AddAttribute(HtmlTextWriterAttribute.Onclick, "(" + click + ")(window['" + (ClientInstanceName ?? ClientID) + "'] || this, {processOnServer: " + (AutoPostBack ? "true" : "false") + "});");
             base.AddAttributesToRender(writer);
