@@ -131,6 +131,8 @@ namespace DevExpress.XtraTab
         {
             base.OnSelecting(e);
             if (syncing || e.Cancel) return;
+            // without tab headers the user has no way to another page (no header to click, no key): only the code moves
+            if (showHeader == DefaultBoolean.False) { e.Cancel = true; return; }
             var c = new TabPageChangingEventArgs(current, e.TabPage as XtraTabPage);
             SelectedPageChanging?.Invoke(this, c);
             e.Cancel = c.Cancel;
