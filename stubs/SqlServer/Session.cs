@@ -287,7 +287,7 @@ namespace SqlServerStandIn
                 if (NoopProcs.Contains(name.ToUpperInvariant())) return outs;
                 throw new SqlError(2812, "Could not find stored procedure '" + name + "'.");
             }
-            bool nc = NoCount;
+            bool nc = NoCount; var temps = TempTables();
             if (++depth > 32) { depth = 0; throw new SqlError(217, "Maximum stored procedure, function, trigger, or view nesting level exceeded (limit 32)."); }
             try
             {
@@ -297,7 +297,23 @@ namespace SqlServerStandIn
                 foreach (var p in rt.Params.Where(p => p.Output)) outs[p.Name] = f.Vars[p.Name].V;
                 return outs;
             }
-            finally { depth--; NoCount = nc; }
+            finally
+            {
+                depth--; NoCount = nc;
+                // as SQL Server: a #table that the procedure created is dropped when it ends, also when it failed
+                foreach (var t in TempTables()) if (!temps.Contains(t)) try { Exec("DROP TABLE IF EXISTS temp." + Rewriter.Q(t)); } catch { }
+            }
+        }
+
+        HashSet<string> TempTables()
+        {
+            var s = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+            using (var cmd = Conn.CreateCommand())
+            {
+                cmd.CommandText = "SELECT name FROM temp.sqlite_master WHERE type = 'table' AND name LIKE '#%'";
+                using (var rd = cmd.ExecuteReader()) while (rd.Read()) s.Add(rd.GetString(0));
+            }
+            return s;
         }
 
         Frame Bind(Routine rt, IList<(string name, object val, bool output)> args)
