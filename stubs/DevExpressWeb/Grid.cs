@@ -330,6 +330,24 @@ namespace DevExpress.Web
                 Controls.Add(editForm);
                 Templates.EditForm.InstantiateIn(editForm);
             }
+            CreateRows();
+        }
+
+        // The grid's rows are made as it builds them (binding, or its rows made again from the view state on a
+        // post-back, before the posted values are read), each raising HtmlRowCreated once its cells' templates are
+        // there, as the real grid does: a template's list filled there has its items when its posted value is loaded.
+        // A row keeps what the handler gave it (attributes, style) for its rendering.
+        readonly List<TableRow> htmlRows = new List<TableRow>();
+        readonly List<object> htmlRowsFor = new List<object>();
+        void CreateRows()
+        {
+            htmlRows.Clear(); htmlRowsFor.Clear();
+            for (int i = 0; i < rows.Count; i++)
+            {
+                var tr = new TableRow();
+                htmlRows.Add(tr); htmlRowsFor.Add(rows[i]);
+                HtmlRowCreated?.Invoke(this, new ASPxGridViewTableRowEventArgs(tr, i, GridViewRowType.Data, Field(rows[i], KeyFieldName)) { Grid = this });
+            }
         }
 
         public Control FindRowCellTemplateControl(int visibleIndex, GridViewDataColumn column, string id)
@@ -411,9 +429,11 @@ namespace DevExpress.Web
                 tr.Cells.Add(new TableCell { Text = HttpUtility.HtmlEncode(SettingsText.EmptyDataRow), ColumnSpan = Math.Max(1, cols.Count) });
                 table.Rows.Add(tr);
             }
+            if (htmlRowsFor.Count != rows.Count || htmlRowsFor.Where((r, k) => !ReferenceEquals(r, rows[k])).Any()) CreateRows();   // rows the grid came to without building them
             for (int i = 0; i < rows.Count; i++)
             {
-                var tr = new TableRow();
+                var tr = htmlRows[i];
+                tr.Cells.Clear();
                 object key = Field(rows[i], KeyFieldName);
                 foreach (var c in cols)
                 {
@@ -433,7 +453,6 @@ namespace DevExpress.Web
                 // a click on a box, list, link, label or button in the row is that control's, not the row's selection
                 tr.Attributes["onclick"] = Page == null ? "" : "if (!event.target.closest('input,select,textarea,a,label,button')) " + Page.ClientScript.GetPostBackEventReference(this, "SELECT|" + i);
                 if (Selection.IsRowSelected(i) || FocusedRowIndex == i) tr.CssClass = "dxgvFocusedRow";
-                HtmlRowCreated?.Invoke(this, new ASPxGridViewTableRowEventArgs(tr, i, GridViewRowType.Data, key) { Grid = this });
                 HtmlRowPrepared?.Invoke(this, new ASPxGridViewTableRowEventArgs(tr, i, GridViewRowType.Data, key) { Grid = this });
                 table.Rows.Add(tr);
             }
