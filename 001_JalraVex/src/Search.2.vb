@@ -89,6 +89,8 @@ Partial Public Class Search
     Private Shared Function DateTest(ByVal column As String, ByVal criteria As String, ByVal value As String) As String
         Dim d As Date = Today, wk As Date = Today.AddDays(-Today.DayOfWeek), mo As New Date(Today.Year, Today.Month, 1)
         Dim dtFrom As Date, dtTo As Date
+        ' the web profile search's "Is" takes a period of its date list as "In" does
+        If (criteria & "").Trim.ToUpperInvariant = "IS" AndAlso Not IsDate(value) Then criteria = "IN"
         Select Case (criteria & "").Trim.ToUpperInvariant
             Case "WITHIN" : dtFrom = d.AddDays(-Val(value)) : dtTo = d
             Case "IN"

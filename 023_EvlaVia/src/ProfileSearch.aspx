@@ -22,11 +22,11 @@
       </DataItemTemplate></dx:GridViewDataTextColumn>
       <dx:GridViewDataTextColumn FieldName="VALUE" Caption="Value"><DataItemTemplate>
         <dx:ASPxTextBox ID="txtContPropVal" runat="server" Visible="false" />
-        <dx:ASPxComboBox ID="cmbContDateCriteria" runat="server" Visible="false" />
-        <dx:ASPxComboBox ID="CmbDatePropValue" runat="server" Visible="false" />
-        <dx:ASPxDateEdit ID="DtContPropValue" runat="server" Visible="false" />
-        <dx:ASPxSpinEdit ID="SpnPropValue" runat="server" Visible="false" />
-        <dx:ASPxLabel ID="lblContPropVal" runat="server" Visible="false" />
+        <dx:ASPxComboBox ID="cmbContDateCriteria" runat="server" Visible="false" ClientSideEvents-SelectedIndexChanged="function(s){var v=s.value,c=s.closest('td'),show=function(n,b){var e=c.querySelector('[id*='+n+']');if(e)e.style.display=b?'':'none';};show('CmbDatePropValue',v=='IS'||v=='');show('DtContPropValue',v.length==1);show('SpnPropValue',v=='IN'||v=='WITHIN');show('lblContPropVal',v=='IN'||v=='WITHIN');}" />
+        <dx:ASPxComboBox ID="CmbDatePropValue" runat="server" />
+        <dx:ASPxDateEdit ID="DtContPropValue" runat="server" />
+        <dx:ASPxSpinEdit ID="SpnPropValue" runat="server" />
+        <dx:ASPxLabel ID="lblContPropVal" runat="server" />
         <dx:ASPxComboBox ID="cmbFlag" runat="server" Visible="false" />
       </DataItemTemplate></dx:GridViewDataTextColumn>
     </Columns>

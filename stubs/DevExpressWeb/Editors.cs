@@ -235,17 +235,26 @@ namespace DevExpress.Web
         public ListBoxColumnCollection Columns { get; } = new ListBoxColumnCollection();
         public object DataSource { get; set; }
         public string DataSourceID { get; set; }
-        public string TextField { get; set; }
-        public string ValueField { get; set; }
-        public string ImageUrlField { get; set; }
+        public string TextField { get { return textField; } set { textField = FieldSet(textField, value); } }
+        public string ValueField { get { return valueField; } set { valueField = FieldSet(valueField, value); } }
+        public string ImageUrlField { get { return imageUrlField; } set { imageUrlField = FieldSet(imageUrlField, value); } }
         public Type ValueType { get; set; }
         public event EventHandler SelectedIndexChanged;
 
+        // a data field named anew after the list was bound marks it as needing a new binding, done before it renders,
+        // as ASP.NET's list controls do (ProfileSearch binds its date lists, then names their fields)
+        string textField, valueField, imageUrlField;
+        bool boundData, rebind;
+        string FieldSet(string old, string value) { if (boundData && value != old) rebind = true; return value; }
+        protected override void OnPreRender(EventArgs e) { if (rebind) DataBind(); base.OnPreRender(e); }
+
         public override void DataBind()
         {
+            rebind = false;
             OnDataBinding(EventArgs.Empty);
             IEnumerable src = DataSource is DataTable dt ? dt.DefaultView : DataSource is DataSet ds && ds.Tables.Count > 0 ? ds.Tables[0].DefaultView : DataSource as IEnumerable;
             if (src == null) return;
+            boundData = true;
             Items.Clear();
             foreach (object row in src)
             {
