@@ -343,13 +343,12 @@ Partial Public Class frmAddFileFolder
                 trvAdd.Columns("NAME").OptionsColumn.AllowEdit = False
                 trvAdd.OptionsBehavior.Editable = False
             ElseIf e.KeyCode = Keys.F2 Then
-                ' Items from Addins cannot be renamed. SendKeys opens the editor on the focused
+                ' Items from Addins cannot be renamed. ShowEditor opens the editor on the focused
                 ' cell.
                 If impFrom <> ImportFrom.Addins Then
                     trvAdd.OptionsBehavior.Editable = True
                     trvAdd.Columns("NAME").OptionsColumn.AllowEdit = True
-                    'does not work with context menu
-                    System.Windows.Forms.SendKeys.Send("{ENTER}")
+                    trvAdd.ShowEditor()
                 End If
             End If
         Catch ex As Exception

@@ -77,9 +77,9 @@ Partial Public Class frmAddFileFolder
             trvAdd.OptionsBehavior.Editable = True
             trvAdd.Columns(0).OptionsColumn.AllowEdit = True
             trvAdd.OptionsSelection.InvertSelection = True
-            ' Editing must be enabled before ENTER is sent, so that the key opens the editor on
-            ' the focused first column.
-            SendKeys.Send("{ENTER}")
+            ' Editing must be enabled before the editor is shown on the focused first column (as
+            ' ENTER would open it; a key sent by SendKeys reaches no control under Mono).
+            trvAdd.ShowEditor()
         Catch ex As Exception
             WriteLog(ex.ToString())
             If show_error Then

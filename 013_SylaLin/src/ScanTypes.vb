@@ -249,7 +249,8 @@ Partial Public Class frmgdpict_scanner
     End Sub
 
     ' Children the user may list (SELECTDRFL), with their security rows kept for the rights checks. Node values:
-    ' folder name, path of ids, notes, security id, owner, icon; the Tag is the id.
+    ' folder name, path of ids (a drawer's is its id, a folder's its parent's path, "\" and its id), notes, security
+    ' id, owner, icon; the Tag is the id.
     Private Sub FillTree_Batch(ByVal node As DevExpress.XtraTreeList.Nodes.TreeListNode, ByVal intid As Short)
         Dim ds As DataSet = objdb.storeProcedureDataset("SELECTDRFL", New ArrayList From {"INTID", "FLID", "UID"}, New ArrayList From {intid, If(intid = 1, "0", CStr(node.Tag)), DVImport.MainModule.strUserId})
         If dsSecurityRight Is Nothing Then
@@ -261,7 +262,7 @@ Partial Public Class frmgdpict_scanner
         trvLocation.BeginUnboundLoad()
         For Each r As DataRow In ds.Tables(0).Rows
             If Not FileFolderRight(r("SEID").ToString, r("OWNERID").ToString, DVImport.MainModule.RIGHT.LIST, r("FOLDERID").ToString) Then Continue For
-            Dim n As DevExpress.XtraTreeList.Nodes.TreeListNode = trvLocation.AppendNode(New Object() {r("DFNAME"), node("PATH") & "\" & r("FOLDERID").ToString, r("DFDESC"), r("SEID"), r("OWNERID"), r("ICONID")}, node)
+            Dim n As DevExpress.XtraTreeList.Nodes.TreeListNode = trvLocation.AppendNode(New Object() {r("DFNAME"), If(intid = 1, "", node("PATH") & "\") & r("FOLDERID").ToString, r("DFDESC"), r("SEID"), r("OWNERID"), r("ICONID")}, node)
             n.Tag = r("FOLDERID").ToString
             n.HasChildren = True
         Next

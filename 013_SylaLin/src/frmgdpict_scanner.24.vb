@@ -106,9 +106,10 @@ Partial Public Class frmgdpict_scanner
                         trvLocation.Columns.Item(0).OptionsColumn.AllowEdit = True
                         trvLocation.OptionsSelection.InvertSelection = True
                         blnRename_trvFillingLoc = True
-                        ' ENTER opens the editor on the focused name cell. CellValueChanged then
+                        ' ShowEditor opens the editor on the focused name cell, as ENTER does (a key
+                        ' sent by SendKeys reaches no control under Mono). CellValueChanged then
                         ' validates and saves while blnRename_trvFillingLoc is set.
-                        SendKeys.Send("{ENTER}")
+                        trvLocation.ShowEditor()
                     Else
                         XtraMessageBox.Show(Message("A49"), strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         Exit Sub
@@ -131,7 +132,7 @@ Partial Public Class frmgdpict_scanner
                             trvLocation.Columns.Item(0).OptionsColumn.AllowEdit = True
                             trvLocation.OptionsSelection.InvertSelection = True
                             blnRename_trvFillingLoc = True
-                            SendKeys.Send("{ENTER}")
+                            trvLocation.ShowEditor()
                         Else
                             XtraMessageBox.Show(Message("A49"), strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         End If

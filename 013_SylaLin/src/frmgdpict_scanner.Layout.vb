@@ -909,6 +909,8 @@ Partial Class frmgdpict_scanner
         Me.ICONID.Caption = "ICONID"
         Me.Folder.Visible = True
         Me.trvLocation.Dock = DockStyle.Fill
+        ' the tree's cells open no editor but for a Rename (which makes the tree editable for it)
+        Me.trvLocation.OptionsBehavior.Editable = False
         Me.PropProfSim.Dock = DockStyle.Bottom
         Me.PropProfSim.Height = 260
         ' file names and base locations are made from the index values (the mappings stay when a document's values are shown)

@@ -120,10 +120,55 @@ namespace DevExpress.XtraTreeList
         internal void FocusFirst() { if (!loading && lockCount == 0 && SelectedNode == null && Nodes.Count > 0) FocusedNode = Nodes[0]; }
         public void ForceInitialize() { }
         public void BestFitColumns() { }
-        public void PostEditor() { }
-        public void CloseEditor() { }
-        public void ShowEditor() { }
-        public void HideEditor() { }
+        public void PostEditor() => EndEdit(true);
+        public void CloseEditor() => EndEdit(true);
+        public void HideEditor() => EndEdit(false);
+        // The in-place text editor over the focused node's cell (an editable tree, a column that allows editing); what is
+        // typed raises CellValueChanging, Enter or leaving it sets the value (CellValueChanged), Escape drops it.
+        TextBox editor; TreeListNode editNode; TreeListColumn editColumn;
+        public void ShowEditor()
+        {
+            var n = FocusedNode; var c = FocusedColumn ?? Columns.VisibleFirst();
+            if (editor != null || n == null || c == null || !OptionsBehavior.Editable || OptionsBehavior.ReadOnly || !c.OptionsColumn.AllowEdit || c.OptionsColumn.ReadOnly) return;
+            n.TN.EnsureVisible(); var r = n.TN.Bounds;
+            editNode = n; editColumn = c;
+            editor = new InplaceTextBox(this) { Text = n.GetDisplayText(c), Bounds = new Rectangle(r.X, r.Y - 2, Math.Max(r.Width + 20, ClientSize.Width - r.X), r.Height + 4) };
+            editor.TextChanged += (s, e) => { if (s == editor) CellValueChanging?.Invoke(this, new CellValueChangedEventArgs(editNode, editColumn, editor.Text)); };
+            editor.LostFocus += (s, e) => { if (s == editor) EndEdit(true); };
+            Controls.Add(editor); editor.Focus(); if (OptionsBehavior.AutoSelectAllInEditor) editor.SelectAll();
+        }
+        internal void EndEdit(bool post)
+        {
+            var ed = editor; if (ed == null) return;
+            editor = null; var n = editNode; var c = editColumn; editNode = null; editColumn = null;
+            bool had = ed.Focused; Controls.Remove(ed); if (IsHandleCreated) BeginInvoke(new Action(ed.Dispose)); else ed.Dispose(); if (had) Focus();
+            if (post && n != null && map.ContainsKey(n.TN) && ed.Text != n.GetDisplayText(c)) n.SetValue(c, ed.Text);
+        }
+        class InplaceTextBox : TextBox
+        {
+            readonly TreeList tree; public InplaceTextBox(TreeList t) { tree = t; BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle; }
+            protected override bool ProcessCmdKey(ref Message m, Keys keyData)
+            {
+                if (keyData == Keys.Enter || keyData == Keys.Escape) { tree.escaped = keyData == Keys.Escape; tree.EndEdit(keyData == Keys.Enter); return true; }
+                return base.ProcessCmdKey(ref m, keyData);
+            }
+        }
+        // Enter or F2 on the focused cell opens its editor; the key's release then goes to the editor, not to the tree
+        protected override bool IsInputKey(Keys keyData) => keyData == Keys.Enter || base.IsInputKey(keyData);
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            base.OnKeyDown(e);
+            if (e.Handled || editor != null || (e.KeyCode != Keys.Enter && e.KeyCode != Keys.F2) || e.Modifiers != Keys.None) return;
+            ShowEditor(); if (editor != null) e.Handled = true;
+        }
+        protected override void OnKeyUp(KeyEventArgs e) { if (editor == null) base.OnKeyUp(e); }
+        // the release of the Escape that cancelled an edit reaches the tree's KeyUp, not the form's key preview (a dialog's Escape)
+        bool escaped;
+        protected override bool ProcessKeyMessage(ref Message m)
+        {
+            if (m.Msg == 0x101 && escaped && (Keys)(int)m.WParam == Keys.Escape) { escaped = false; return ProcessKeyEventArgs(ref m); }
+            escaped = false; return base.ProcessKeyMessage(ref m);
+        }
         public TreeListNode MoveFirst() { if (Nodes.Count > 0) FocusedNode = Nodes[0]; return FocusedNode; }
         public void MoveNext() { var n = FocusedNode?.TN.NextVisibleNode; if (n != null) FocusedNode = Wrap(n); }
         public TreeListNode FocusedNode
@@ -217,7 +262,13 @@ namespace DevExpress.XtraTreeList
         public new event BeforeExpandEventHandler BeforeExpand;
         public new event NodeEventHandler AfterCollapse;
         public event CellValueChangedEventHandler CellValueChanged, CellValueChanging;
-        internal void RaiseCellValueChanged(TreeListNode n, TreeListColumn c, object v) => CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(n, c, v));
+        // a value set in code within a CellValueChanged handler raises no second CellValueChanged, as on the real control
+        bool inValueChanged;
+        internal void RaiseCellValueChanged(TreeListNode n, TreeListColumn c, object v)
+        {
+            if (inValueChanged) return; inValueChanged = true;
+            try { CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(n, c, v)); } finally { inValueChanged = false; }
+        }
         protected override void OnAfterSelect(TreeViewEventArgs e) { base.OnAfterSelect(e); RaiseFocus(); }
         void RaiseFocus()
         {
