@@ -213,6 +213,7 @@ namespace WebManager
             this.col.Visible = true;
             this.trMain.Columns.Add(this.col);
             this.trMain.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.trMain.OptionsBehavior.Editable = false;   // a page's caption is not edited: the tree is matched by it
             this.pnlTree.Controls.Add(this.trMain);
             this.pnlTree.Dock = System.Windows.Forms.DockStyle.Left;
             this.pnlTree.Width = 200;
