@@ -67,9 +67,9 @@ Partial Public Class frmAddFileFolder
                             ' For "EF" and "F" rows no extension is passed to the name mapping;
                             ' other rows pass the extension of PATH.
                             If trvAdd.FocusedNode("FILEFOLDER") = "EF" Or trvAdd.FocusedNode("FILEFOLDER") = "F" Then
-                                newname = PropProf.SetMappedFileName(trvAdd.FocusedNode.GetValue("PATH").ToString, "", "", Nothing)
+                                newname = PropProf.SetMappedFileName(trvAdd.FocusedNode.GetValue("PATH").ToString, "", trvAdd.FocusedNode.GetValue("NAME").ToString, Nothing)
                             Else
-                                newname = PropProf.SetMappedFileName(trvAdd.FocusedNode.GetValue("PATH").ToString, System.IO.Path.GetExtension(trvAdd.FocusedNode.GetValue("PATH").ToString), "", Nothing)
+                                newname = PropProf.SetMappedFileName(trvAdd.FocusedNode.GetValue("PATH").ToString, System.IO.Path.GetExtension(trvAdd.FocusedNode.GetValue("PATH").ToString), trvAdd.FocusedNode.GetValue("NAME").ToString, Nothing)
                             End If
                             ' The name is read before txtfilename is overwritten, because it is
                             ' the text that ReplaceLastOccurrence searches for in DIR.

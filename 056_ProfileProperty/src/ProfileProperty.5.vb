@@ -252,7 +252,7 @@ Partial Public Class ProfileProperty
                 If FAFile.HasFlag(FileAttribute.Directory) = True Then
                     strextn = ""
                 End If
-                Dim strMappedFileName As String = SetMappedFileName(strdocid, strextn, "", Nothing)
+                Dim strMappedFileName As String = SetMappedFileName(strdocid, strextn, drDoc.Item("NAME").ToString, Nothing)
                 If strMappedFileName = "" Then
                     drFDRow("NAME") = RemoveUnreadablechrs(System.IO.Path.GetFileName(strdocid))
                 Else
