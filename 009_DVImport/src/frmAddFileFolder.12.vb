@@ -223,9 +223,9 @@ Partial Public Class frmAddFileFolder
                             ' EF and F rows pass no extension. All other rows pass the extension
                             ' taken from their path.
                             If trvAdd.FocusedNode("FILEFOLDER") = "EF" Or trvAdd.FocusedNode("FILEFOLDER") = "F" Then
-                                txtfilename.Text = PropProf.SetMappedFileName(srcRow(dr).Item(1), "", "", Nothing)
+                                txtfilename.Text = PropProf.SetMappedFileName(srcRow(dr).Item(1), "", srcRow(dr).Item("NAME").ToString, Nothing)
                             Else
-                                txtfilename.Text = PropProf.SetMappedFileName(srcRow(dr).Item(1), System.IO.Path.GetExtension(srcRow(dr).Item(1)), "", Nothing)
+                                txtfilename.Text = PropProf.SetMappedFileName(srcRow(dr).Item(1), System.IO.Path.GetExtension(srcRow(dr).Item(1)), srcRow(dr).Item("NAME").ToString, Nothing)
                             End If
 
                             txtNotes.Text = PropProf.SetMappedDocNotes(srcRow(dr).Item(1), "", Nothing)

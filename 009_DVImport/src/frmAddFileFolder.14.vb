@@ -13,7 +13,7 @@ Partial Public Class frmAddFileFolder
     Private ReadOnly Property TreeTable() As DataTable
         Get
             Dim dt As New DataTable("SOURCE")
-            For Each strCol As String In {"PATH", "NAME", "DIR", "DIRID", "FILEFOLDER", "PARENT", "HASHCODE", "SECTION"}
+            For Each strCol As String In {"NAME", "PATH", "DIR", "DIRID", "FILEFOLDER", "PARENT", "HASHCODE", "SECTION"}
                 dt.Columns.Add(strCol, GetType(String))
             Next
             dt.Columns.Add("CREATEDDATE", GetType(Object))
