@@ -99,7 +99,6 @@ Namespace MelranexUserSettings
             scan_man_prof_size
             scan_man_tree_size
             upcSearchFolder
-            wsOpenvault
             AutomaticLogoutIfBrowserIsIdle = WebLogOutOnBrowserIdle
             IdleTime = WebLogOutOnBrowserIdle
             OpenTklInNewBrowserTab = ShowTaskInNewTab
@@ -117,6 +116,7 @@ Namespace MelranexUserSettings
             Tag104 = WebShowProfilePanel
             Tag105 = WebProfilePanelWidth
             Tag114 = General_EnableSearchOption
+            wsOpenvault = OpenVaultWindowSize
         End Enum
 
         Private ReadOnly _UserID As String
