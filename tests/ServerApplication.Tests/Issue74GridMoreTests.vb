@@ -10,11 +10,6 @@ Public Class Issue74GridMoreTests
         Connect(fx)
     End Sub
 
-    Private Shared Sub Raise(ByVal c As Control, ByVal ev As String, ByVal e As EventArgs)
-        GetType(Control).GetMethod(ev, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
-        Application.DoEvents()
-    End Sub
-
     ' Watch folder wizard, Add, two indexes ticked, OK, a value typed into each row's Value cell and Enter: the Index
     ' column stays in view (the table is not scrolled past it).
     <Fact>

@@ -22,10 +22,10 @@ Public Class Issue79WizardTests
                                               Click(d, "btnNext2")
                                               Boxes.Find(Of CheckEdit)(d, "cmbPDF").Checked = True
                                               Dim r As System.Drawing.Rectangle = tc.GetTabRect(2)
-                                              User(tc, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0))
+                                              Raise(tc, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0))
                                               tc.Focus()
                                               For Each k As Keys In {Keys.Control Or Keys.Next, Keys.End, Keys.Right}
-                                                  User(tc, "OnKeyDown", New KeyEventArgs(k))
+                                                  Raise(tc, "OnKeyDown", New KeyEventArgs(k))
                                               Next
                                               pages.Add(tc.SelectedTabPage.Name)
                                               Click(d, "btnNext3")
@@ -51,10 +51,5 @@ Public Class Issue79WizardTests
             Assert.Equal({CStr(MainModule.GetMethod("Message").Invoke(Nothing, {"EM15"}))}, b.Texts)
         End Using
         f.Dispose()
-    End Sub
-
-    Private Shared Sub User(ByVal c As Control, ByVal ev As String, ByVal e As EventArgs)
-        GetType(Control).GetMethod(ev, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
-        Application.DoEvents()
     End Sub
 End Class

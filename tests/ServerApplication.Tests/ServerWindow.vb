@@ -55,6 +55,12 @@ Friend Module ServerWindow
         Application.DoEvents()
     End Sub
 
+    ' A control's own handler of a user's mouse or key event (OnMouseDown, OnKeyDown ...), as the message loop calls it.
+    Friend Sub Raise(ByVal c As Control, ByVal ev As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(ev, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
+        Application.DoEvents()
+    End Sub
+
     Friend Sub Click(ByVal f As Control, ByVal button As String)
         Boxes.Find(Of SimpleButton)(f, button).PerformClick()
         Application.DoEvents()
