@@ -189,13 +189,14 @@ Friend NotInheritable Class Boxes
             ' Mono shows a form while its Load still runs (and may pump DoEvents): wait until Shown.
             If h IsNot Nothing AndAlso Not CBool(GetType(Form).GetField("shown_raised", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)) Then Continue For
             If h IsNot Nothing AndAlso seen.Add(f) Then
-                ' Posted, so the tick ends first: the handler may open another modal dialog. A handler that fails closes it.
+                ' Posted, so the tick ends first: the handler may open another modal dialog. A handler that fails closes it;
+                ' its exception is kept here, as Mono drops one thrown in a posted call.
                 f.BeginInvoke(New Action(Sub()
                                              Try
                                                  h(f)
-                                             Catch
+                                             Catch ex As Exception
+                                                 failure = ex
                                                  f.Close()
-                                                 Throw
                                              End Try
                                          End Sub))
                 Exit For
