@@ -4,7 +4,7 @@ Imports DevExpress.XtraEditors
 ''' <summary>
 ''' Result of the Audit Trail tab's query: the AUDITEVENT rows between the two dates (an open
 ''' bound is Date.MinValue), of the chosen users (by name) and events (by EventID), and of the
-''' chosen file or folder (all when strFileId is empty).
+''' chosen file or folder (all when strFileId is empty). Each event is named as the tab's Events list names its id.
 ''' </summary>
 Public Class frmAuditNew
     Inherits DevExpress.XtraEditors.XtraForm
@@ -61,10 +61,22 @@ Public Class frmAuditNew
                 da.Fill(dt)
             End Using
             gdAudit.DataSource = dt
+            gvAudit.Columns("FILEFOLDERNAME").Caption = My.Resources.Grid_Cap_FileFolderName
+            gvAudit.Columns("USERNAME").Caption = My.Resources.Grid_Cap_UserName
+            gvAudit.Columns("EVENTTIME").Caption = My.Resources.Grid_Cap_DateTime
+            gvAudit.Columns("EVENT").Caption = My.Resources.Grid_Cap_Event
+            gvAudit.Columns("REMARKS").Caption = My.Resources.Cap_Remarks
         Catch ex As Exception
             WriteLogServer(ex.ToString)
             If show_error Then MessageBox.Show(ex.ToString)
         End Try
+    End Sub
+
+    ''' <summary>An event by its name in the main window's Events list (EventName by EventID); one the list leaves out keeps its number.</summary>
+    Private Sub gvAudit_CustomColumnDisplayText(sender As Object, e As DevExpress.XtraGrid.Views.Base.CustomColumnDisplayTextEventArgs) Handles gvAudit.CustomColumnDisplayText
+        If e.Column.FieldName <> "EVENT" OrElse e.Value Is Nothing OrElse e.Value Is DBNull.Value Then Exit Sub
+        Dim names() As DataRow = CType(objSerMan.chkAudit.Properties.DataSource, DataTable).Select("EventID = " & CInt(e.Value))
+        If names.Length > 0 Then e.DisplayText = names(0)("EventName").ToString
     End Sub
 
     ''' <summary>Adds "AND column IN (@p0, @p1, ...)" for a non-empty list.</summary>
