@@ -35,6 +35,7 @@ Partial Class DVUserControl
         Me.txtDesc = New DevExpress.XtraEditors.TextEdit()
         Me.chkActive = New DevExpress.XtraEditors.CheckEdit()
         Me.chkReadOnly = New DevExpress.XtraEditors.CheckEdit()
+        Me.chkAllowWeb = New DevExpress.XtraEditors.CheckEdit()
         Me.grpGroups = New DevExpress.XtraEditors.GroupControl()
         Me.chkGroups = New DevExpress.XtraEditors.CheckedListBoxControl()
         Me.cmdSave = New DevExpress.XtraEditors.SimpleButton()
@@ -45,7 +46,7 @@ Partial Class DVUserControl
         '
         'pnlMain
         '
-        Me.pnlMain.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblUser, Me.txtUser, Me.lblPwd, Me.txtPwd, Me.cmdChangePwd, Me.lblConPwd, Me.txtConPwd, Me.lblFullName, Me.txtFullName, Me.lblEmail, Me.txtEmail, Me.lblDesc, Me.txtDesc, Me.chkActive, Me.chkReadOnly, Me.grpGroups})
+        Me.pnlMain.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblUser, Me.txtUser, Me.lblPwd, Me.txtPwd, Me.cmdChangePwd, Me.lblConPwd, Me.txtConPwd, Me.lblFullName, Me.txtFullName, Me.lblEmail, Me.txtEmail, Me.lblDesc, Me.txtDesc, Me.chkActive, Me.chkReadOnly, Me.chkAllowWeb, Me.grpGroups})
         Me.pnlMain.Location = New System.Drawing.Point(0, 0)
         Me.pnlMain.Name = "pnlMain"
         Me.pnlMain.Size = New System.Drawing.Size(455, 365)
@@ -114,30 +115,35 @@ Partial Class DVUserControl
         Me.chkReadOnly.Properties.Caption = "Read-only user"
         Me.chkReadOnly.Size = New System.Drawing.Size(190, 19)
         Me.chkReadOnly.TabIndex = 7
+        Me.chkAllowWeb.Location = New System.Drawing.Point(128, 205)
+        Me.chkAllowWeb.Name = "chkAllowWeb"
+        Me.chkAllowWeb.Properties.Caption = "Web access"
+        Me.chkAllowWeb.Size = New System.Drawing.Size(190, 19)
+        Me.chkAllowWeb.TabIndex = 8
         '
         'grpGroups
         '
         Me.grpGroups.Controls.Add(Me.chkGroups)
-        Me.grpGroups.Location = New System.Drawing.Point(12, 208)
+        Me.grpGroups.Location = New System.Drawing.Point(12, 232)
         Me.grpGroups.Name = "grpGroups"
-        Me.grpGroups.Size = New System.Drawing.Size(428, 145)
+        Me.grpGroups.Size = New System.Drawing.Size(428, 121)
         Me.grpGroups.Text = "Groups"
         Me.chkGroups.Dock = System.Windows.Forms.DockStyle.Fill
         Me.chkGroups.Name = "chkGroups"
-        Me.chkGroups.TabIndex = 8
+        Me.chkGroups.TabIndex = 9
         '
         'cmdSave, cmdCancel
         '
         Me.cmdSave.Location = New System.Drawing.Point(285, 372)
         Me.cmdSave.Name = "cmdSave"
         Me.cmdSave.Size = New System.Drawing.Size(75, 23)
-        Me.cmdSave.TabIndex = 9
+        Me.cmdSave.TabIndex = 10
         Me.cmdSave.Text = "&Save"
         Me.cmdSave.Visible = False
         Me.cmdCancel.Location = New System.Drawing.Point(366, 372)
         Me.cmdCancel.Name = "cmdCancel"
         Me.cmdCancel.Size = New System.Drawing.Size(75, 23)
-        Me.cmdCancel.TabIndex = 10
+        Me.cmdCancel.TabIndex = 11
         Me.cmdCancel.Text = "&Cancel"
         Me.cmdCancel.Visible = False
         '
@@ -171,6 +177,7 @@ Partial Class DVUserControl
     Friend WithEvents txtDesc As DevExpress.XtraEditors.TextEdit
     Friend WithEvents chkActive As DevExpress.XtraEditors.CheckEdit
     Friend WithEvents chkReadOnly As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents chkAllowWeb As DevExpress.XtraEditors.CheckEdit
     Friend WithEvents grpGroups As DevExpress.XtraEditors.GroupControl
     Friend WithEvents chkGroups As DevExpress.XtraEditors.CheckedListBoxControl
     Friend WithEvents cmdSave As DevExpress.XtraEditors.SimpleButton

@@ -4,7 +4,7 @@ Imports GalbeRio.ModMain
 
 ''' <summary>
 ''' Creates (intSaveMode 1) or edits (2) a DV user: name, password, full name, e-mail, description, active,
-''' read-only and groups. 014's FrmDVnewuser hosts it. NamedUser and ReadonllyUser are the licence's limits for
+''' read-only, web access and groups. 014's FrmDVnewuser hosts it. NamedUser and ReadonllyUser are the licence's limits for
 ''' new named and read-only users, set by the host; openFor 1 makes a concurrent user, which they do not limit.
 ''' After a save or load the user's values stand in UserID, UserName, FullName, Email, Active, ReadOnlyUser,
 ''' Authentication ("1" for a directory user) and Groups (each group id followed by a comma).
@@ -34,7 +34,7 @@ Public Class DVUserControl
     Public Property UserName As String
     Public openFor As Integer
     Public intSaveMode As Short
-    ' Kept from the loaded user, as this form does not edit them.
+    ' Kept from the loaded user, as this form does not edit it.
     Private strAppRight As String = "NNNNNNNNNNNN"
     Private blnAllowWeb As Boolean
 
@@ -75,6 +75,7 @@ Public Class DVUserControl
 
     Private Sub DVUserControl_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         LoadApplicationIcon(ParentForm)
+        chkAllowWeb.Visible = ShowAllowWebAccess
         Try
             Dim dsUser As DataSet = objDB.storeProcedureDataset("GETUSERDATA", New ArrayList From {"UID"}, New ArrayList From {If(intSaveMode = 2, UserID, "0")})
             chkGroups.DisplayMember = "GROUPNAME"
@@ -108,6 +109,7 @@ Public Class DVUserControl
         chkReadOnly.Enabled = False
         If Not IsDBNull(r("APPRIGHT")) Then strAppRight = r("APPRIGHT").ToString
         blnAllowWeb = CBool(r("ALLOWWEBACCESS"))
+        chkAllowWeb.Checked = blnAllowWeb
         Authentication = CInt(r("AUTHENTICATION")).ToString
         ' The password is not shown; it changes through FrmChangePassword. A directory user keeps its
         ' directory name and signs in with its domain password.
@@ -138,6 +140,7 @@ Public Class DVUserControl
         Email = txtEmail.Text.Trim
         Active = chkActive.Checked
         ReadOnlyUser = chkReadOnly.Checked
+        blnAllowWeb = chkAllowWeb.Checked
         Groups = String.Concat(chkGroups.CheckedItems.Select(Function(g) g.ToString & ","))
     End Sub
 
