@@ -3873,7 +3873,7 @@ namespace Resources {
         }
         
         /// <summary>
-        ///   Looks up a localized string similar to Virutal path of the source file.
+        ///   Looks up a localized string similar to Original file.
         /// </summary>
         internal static string Original_file {
             get {
