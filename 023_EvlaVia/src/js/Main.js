@@ -24,7 +24,7 @@ function GetFileData(id, name) {
 document.addEventListener('click', function (e) {
   var row = e.target.closest ? e.target.closest('#GrdMain tr') : null, name = row && row.querySelector('td[data-field="NAME"]');
   var cell = row && row.querySelector('td[data-field="ID"]'), id = cell ? cell.textContent : '';
-  if (name && id.indexOf('FL') == 0) sessionStorage.setItem('preview', id + '||' + name.textContent + '||0');
+  if (name && id.indexOf('FL') == 0 && !e.ctrlKey) sessionStorage.setItem('preview', id + '||' + name.textContent + '||0');
 }, true);
 window.addEventListener('load', function () {
   var data = JSON.parse(field('hdnPDFFileData').value || '{}').PDFILEDATA, ask = sessionStorage.getItem('preview');

@@ -32,6 +32,20 @@ function mnuLinks(flip) {
 }
 document.addEventListener('click', function (x) { if (/^btnShowHide(Link|SR)$/.test(x.target.id)) { x.preventDefault(); mnuLinks(true); } });
 document.addEventListener('change', function (x) { if (x.target.id == 'cmbSR') mnuLinks(); });
+// the grid's rows marked by Ctrl+click (again: unmarked; a plain click on a row drops them), kept for the folder listed
+// across the page's post-backs (a right-click makes the row's menu on the server)
+function mnuMarked() { var m = JSON.parse(sessionStorage.getItem('mnuMarked') || 'null'); return m && m.fd == mnuTreeID() ? m.ids : []; }
+function mnuMark(ids) {
+  sessionStorage.setItem('mnuMarked', JSON.stringify({ fd: mnuTreeID(), ids: ids }));
+  document.querySelectorAll('#GrdMain tr[data-key]').forEach(function (r) { var c = r.querySelector('td[data-field="ID"]'); r.classList.toggle('mnuMarked', !!c && ids.indexOf(c.textContent) >= 0); });
+}
+document.addEventListener('click', function (x) {
+  var r = x.target.closest && x.target.closest('#GrdMain tr[data-key]'), c = r && r.querySelector('td[data-field="ID"]');
+  if (!c || !x.ctrlKey) { if (r) sessionStorage.removeItem('mnuMarked'); return; }
+  x.stopPropagation(); x.preventDefault();
+  var ids = mnuMarked(), i = ids.indexOf(c.textContent); if (i < 0) ids.push(c.textContent); else ids.splice(i, 1); mnuMark(ids);
+}, true);
+document.addEventListener('DOMContentLoaded', function () { var s = document.createElement('style'); s.textContent = '#GrdMain tr.mnuMarked td { background: #cfe0f5; }'; document.head.appendChild(s); mnuMark(mnuMarked()); });
 function mnuNeed(id, what) { if (!id) alert('Select ' + (what || 'a folder or file') + ' first.'); return !!id; }
 
 // ToolbarMain (ClientSideEvents ItemClick), ContextMenuMainGrid (a grid row) and ContextMenuEmptyGrid (the tree's folder)
@@ -97,6 +111,18 @@ function OnMainMenuItemClick(s, e) {
       else mnuOpen('rptShareHistory.aspx?LINK=' + (n == 'TISIGNCERT' ? 'SR' : lt) + '&TOKENID=' + q(tk), e.item.GetText());
       break;
     case 'Clear Status': if (mnuNeed(it.id)) __doPostBack('', 'ClearStatus##' + it.id); break;
+    // cut / copy: the rows marked (Ctrl+click) and the row right-clicked, with the tree's folder they are listed in; paste
+    // into the folder right-clicked in the tree, or a folder's row: Main's grid callback moves or copies them there (its
+    // messages say why not) and lists the tree's folder again
+    case 'Cut': case 'Copy':
+      var ids = mnuMarked(); if (mnuRowID() && ids.indexOf(mnuRowID()) < 0) ids.push(mnuRowID());
+      if (mnuNeed(ids.join(''), 'files or folders')) { sessionStorage.setItem('mnuClip', JSON.stringify({ op: n.toUpperCase(), ids: ids.join(','), from: fd })); mnuMark([]); }
+      break;
+    case 'Paste':
+      var clip = JSON.parse(sessionStorage.getItem('mnuClip') || 'null'), to = /^FD/.test(it.id) ? it.id : fd;
+      if (!clip) alert('Cut or copy files or folders first.');
+      else if (mnuNeed(to, 'a folder')) GrdMain.PerformCallback('CutCopyFileFolderList##' + clip.op + '##' + clip.ids + '##' + to + '####' + clip.from);
+      break;
     default:
       if (mnuWorkflowItem(e.item)) break;
       // the administrator's count and list reports (TIReportCountReport1..5, TIReportListReport1..5): ReportViewer builds
