@@ -413,7 +413,7 @@ namespace EvlaVia
 
                 if (e.Argument.StartsWith("CutCopyFileFolderList##"))
                 {
-                    //##SESSIONKEY##FFIDs,##FolderIDTo##CUT/COPY
+                    //<CUT|COPY>##<ids,>##<target folder>##(not read)##<source folder>
                     string[] arrCuCopy = e.Argument.Replace("CutCopyFileFolderList##", "").Split(new string[] { "##" }, StringSplitOptions.None);
                     string[] arrFFIDs = arrCuCopy[1].Split(new string[] { "," }, StringSplitOptions.None);
                     CutCopyFileFolder(arrFFIDs, arrCuCopy[2], arrCuCopy[0], arrCuCopy[4]);

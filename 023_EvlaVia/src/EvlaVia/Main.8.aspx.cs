@@ -46,8 +46,11 @@ namespace EvlaVia
                 string[] arrFilesFolders = values[1].Split(new string[] { "," }, StringSplitOptions.None);
                 // Parameters arrive as parts separated by "##". values[1] holds a comma-separated
                 // list of items, and values[0], values[2] and values[4] go to CutCopyFileFolder.
-                // values[3] is not read.
-                this.CutCopyFileFolder(arrFilesFolders, values[2], values[0], values[4]);
+                // values[3] is not read. Names the target already holds are offered in the unprocessed list (new
+                // version, overwrite or keep both).
+                Session["DTDUPFILEFOLDER"] = null;
+                if (!this.CutCopyFileFolder(arrFilesFolders, values[2], values[0], values[4]) && Session["DTDUPFILEFOLDER"] != null)
+                    ScriptManager.RegisterStartupScript(this, GetType(), "PASTEDUP", "mnuOpen('unprocessedlist.aspx?DEST=" + HttpUtility.UrlEncode(values[2]) + "&OPERATION=" + HttpUtility.UrlEncode(values[0]) + "', 'Paste');", true);
 
                 using (ClsGrid ClsGrd = new ClsGrid())
                 {
