@@ -664,6 +664,7 @@ Namespace MelranexWorkflow
                         If intActed < objTrans.PARTICIPANTCOUNT Then Return True
                 End Select
 
+                RunTransitionActions(objTrans, InstanceID)
                 If objTrans.COMPLETESWF OrElse (objTrans.MOVESTOSTEP & "") = "" Then
                     Execute("UPDATE WFINSTANCEMASTER SET COMPLETED=1,COMPLETEDDATE=GETDATE(),COMPLETIONTYPE=@TYPE,COMPLETEDBY=@BY WHERE INSTANCEID=@I",
                             "TYPE", CompletionType, "BY", ActionBy, "I", InstanceID)
@@ -688,6 +689,102 @@ Namespace MelranexWorkflow
                 If show_error Then Throw
                 Return False
             End Try
+        End Function
+
+        ''' <summary>
+        ''' Carries out the transition's document actions on each document of the instance, in the form the
+        ''' transition designer (031 dvWFTransitionActions) stores them; an action left empty changes nothing.
+        ''' A location is a folder id, or id♠subfolders (made through CREATEFOLDERPATH); subfolders and a new
+        ''' name may hold &lt;&lt;Index&gt;&gt; and date/time fields, filled from each document's own values.
+        ''' </summary>
+        Private Sub RunTransitionActions(ByVal t As WFStepTransitions, ByVal InstanceID As Integer)
+            Try
+                Dim dtInst As DataTable = QueryTable("SELECT DOCIDS FROM WFINSTANCEMASTER WHERE INSTANCEID=@I", "I", InstanceID)
+                If dtInst.Rows.Count = 0 Then Exit Sub
+                Dim objFlag As New Flag
+                For Each strID As String In CStr(dtInst.Rows(0)(0) & "").Split(","c).Select(Function(s) s.Trim).Where(Function(s) s.StartsWith("FL"))
+                    Dim dr As DataRow = QueryTable("SELECT FILENAME,FOLDERID,PROFID,NOTES FROM CONTAINER WHERE FILEID=@F", "F", strID).Rows.Cast(Of DataRow).FirstOrDefault
+                    If dr Is Nothing Then Continue For
+                    If t.TRANSFLAGID <> 0 Then objFlag.Assign_Clear_Flag(If(t.TRANSFLAGID = -1, FlagOperation.ClearFlag, FlagOperation.AssignFlag), strID, ActionBy, Nothing, t.TRANSFLAGID)
+                    If (t.TRANSINDEXIDS & "") <> "" Then
+                        Dim arrIDs() As String = t.TRANSINDEXIDS.Split(","c), arrVals() As String = (t.TRANSINDEXVALUES & "").Split("♠"c)
+                        For i As Integer = 0 To arrIDs.Length - 1
+                            Execute("DELETE FROM FILEPROPERTIES WHERE FILEID=@F AND PROPERTYID=@P", "F", strID, "P", arrIDs(i).Trim)
+                        Next
+                        objDB.storeProcedureNonQuery("UPDATEFILEFOLDERPROPERTY", New ArrayList From {"PROPERTYID", "PROPERTYVALUE", "FILEID", "PROFILEID", "USERID"},
+                            New ArrayList From {String.Join("♠", arrIDs) & "♠", String.Join("♠", arrVals) & "♠", strID, dr("PROFID"), ActionBy})
+                    End If
+                    If (t.TRANSDOCNOTES & "") <> "" Then
+                        Execute("UPDATE CONTAINER SET NOTES=@N WHERE FILEID=@F OR LINKTO=@F", "F", strID, "N", (Now.ToString & " " & UserFullname & ":" & vbCrLf & t.TRANSDOCNOTES.Trim & vbCrLf & vbCrLf & CStr(dr("NOTES") & "").Trim).Trim)
+                    End If
+                    If (t.TransDesc & "") <> "" Then Execute("UPDATE CONTAINER SET FILEDESC=@D WHERE FILEID=@F", "F", strID, "D", t.TransDesc)
+                    If (t.TransSecTempID & "") <> "" Then
+                        Execute("UPDATE CONTAINER SET SECURITYID=" & If(t.TransSecTempID = "<<CLEAR>>", "(SELECT SECURITYID FROM FOLDERSTRUCTURE WHERE FOLDERID=@FD)", "@S") & " WHERE FILEID=@F",
+                                "F", strID, "S", t.TransSecTempID, "FD", dr("FOLDERID"))
+                    End If
+                    If (t.TransRenameFile & "") <> "" Then
+                        Dim strName As String = FillFields(t.TransRenameFile, strID).Trim & IO.Path.GetExtension(CStr(dr("FILENAME")))
+                        If strName <> CStr(dr("FILENAME")) Then
+                            strName = CStr(QueryTable("SELECT DBO.FILEMAXNAME(@N,@FD)", "N", strName, "FD", dr("FOLDERID")).Rows(0)(0))
+                            Execute("UPDATE CONTAINER SET FILENAME=@N,FILEMODIFIEDDATE=GETDATE() WHERE FILEID=@F", "F", strID, "N", strName)
+                        End If
+                    End If
+                    If (t.TransRelateTo & "") <> "" Then objDB.storeProcedureNonQuery("NEWRELATION", New ArrayList From {"SOURCE_ID", "DESTINATIONID"}, New ArrayList From {strID, t.TransRelateTo})
+                    If (t.TransLinkLoc & "") <> "" Then
+                        Dim strName As String = CStr(QueryTable("SELECT FILENAME FROM CONTAINER WHERE FILEID=@F", "F", strID).Rows(0)(0))
+                        objDB.storeProcedureNonQuery("NEWFILE", New ArrayList From {"FID", "FNAME", "UID", "LINKTO"}, New ArrayList From {FolderOf(t.TransLinkLoc, strID), strName & ".lnk", ActionBy, strID})
+                    End If
+                    For Each arrLoc As String() In {({"COPY", t.TRANSCOPYLOC}), ({"CUT", t.TRANSMOVELOC})}
+                        If (arrLoc(1) & "") = "" Then Continue For
+                        Dim strDest As String = FolderOf(arrLoc(1), strID)
+                        Dim strDup As String = CStr(QueryTable("SELECT DBO.ISDUPLICATEBYID(@F,@D)", "F", strID, "D", strDest).Rows(0)(0)).Trim
+                        ' a name already in the folder gets a free one (DBO.FILEMAXNAME), as no one is asked here
+                        objDB.storeProcedureNonQuery("CUTCOPYPASTE", New ArrayList From {"FFID", "OPERATION", "DESTID", "UID", "DUPLICATE", "USERDECISION", "VERSIONNOTE", "DUPLICATEFID"},
+                            New ArrayList From {strID, arrLoc(0), strDest, ActionBy, If(strDup = "-1", 0, 1), 0, "", strDup})
+                    Next
+                    If (t.TransSectionID & "") <> "" Then
+                        Dim objSection As Object = DBNull.Value
+                        ' a section of the folder the document is in now; the designer's "clear section" entry is the one name in angle brackets
+                        Dim objFolder As Object = QueryTable("SELECT FOLDERID FROM CONTAINER WHERE FILEID=@F", "F", strID).Rows(0)(0)
+                        If Not t.TransSectionID.StartsWith("<<") Then
+                            For intTry As Integer = 1 To 2
+                                Dim arrOut As New ArrayList
+                                objDB.storeProcedureNonQuery("GET_SECTIONIDBYNAME", New ArrayList From {"SECTIONNAME", "FOLDERID", "SECTIONID"}, New ArrayList From {t.TransSectionID, objFolder, ""},
+                                    New ArrayList From {1, 1, 2}, arrOut, New ArrayList From {SqlDbType.NVarChar, SqlDbType.VarChar, SqlDbType.VarChar}, New ArrayList From {240, 10, 10})
+                                objSection = arrOut(0)
+                                If CStr(objSection & "").Trim <> "-1" Then Exit For
+                                objDB.storeProcedureNonQuery("ADDSECTION", New ArrayList From {"SECTIONNAME", "FID"}, New ArrayList From {t.TransSectionID, objFolder})
+                            Next
+                        End If
+                        Execute("UPDATE CONTAINER SET SECTIONID=@S WHERE FILEID=@F", "F", strID, "S", objSection)
+                    End If
+                Next
+            Catch ex As Exception
+                WriteLog(ex.ToString)
+                If show_error Then Throw
+            End Try
+        End Sub
+
+        ''' <summary>The folder of a stored location (id, or id♠subfolders with fields), its subfolders made as needed.</summary>
+        Private Function FolderOf(ByVal strLoc As String, ByVal FileID As String) As String
+            Dim arrLoc() As String = strLoc.Split("♠"c)
+            If arrLoc.Length < 2 OrElse arrLoc(1).Trim("\"c) = "" Then Return arrLoc(0)
+            Dim arrOut As New ArrayList
+            objDB.storeProcedureNonQuery("CREATEFOLDERPATH", New ArrayList From {"FOLDERPATH", "FOLDERID", "UID", "FOLDERIDPATH"}, New ArrayList From {FillFields(arrLoc(1), FileID).Trim("\"c), arrLoc(0), ActionBy, ""},
+                New ArrayList From {1, 1, 1, 2}, arrOut, New ArrayList From {SqlDbType.NVarChar, SqlDbType.VarChar, SqlDbType.Char, SqlDbType.Char}, New ArrayList From {-1, 11, 6, 10})
+            Return CStr(arrOut(0)).Trim
+        End Function
+
+        ''' <summary>The designers' fields filled in: &lt;&lt;Index name&gt;&gt; with the document's value, the date and time ones with now.</summary>
+        Private Shared Function FillFields(ByVal strText As String, ByVal FileID As String) As String
+            For Each dr As DataRow In QueryTable("SELECT P.PROPERTYNAME,FP.PROPERTYVALUE FROM FILEPROPERTIES FP INNER JOIN PROPERTIES P ON P.PROPERTYID=FP.PROPERTYID WHERE FP.FILEID=@F", "F", FileID).Rows
+                strText = strText.Replace("<<" & CStr(dr(0)) & ">>", dr(1) & "")
+            Next
+            For Each kv As String() In {({"DDMMYYYY", "ddMMyyyy"}), ({"MMDDYYYY", "MMddyyyy"}), ({"YYYYMMDD", "yyyyMMdd"}), ({"HHmiss", "HHmmss"}), ({"hhmisstt", "hhmmsstt"}),
+                                        ({"DDD", "ddd"}), ({"DD", "dd"}), ({"MMM", "MMM"}), ({"MM", "MM"}), ({"YYYY", "yyyy"}), ({"YY", "yy"}), ({"HH", "HH"}), ({"hh", "hh"}), ({"mi", "mm"}), ({"ss", "ss"}), ({"tt", "tt"})}
+                strText = strText.Replace("<<" & kv(0) & ">>", Now.ToString(kv(1)))
+            Next
+            Return strText
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
