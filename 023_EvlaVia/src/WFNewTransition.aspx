@@ -12,6 +12,9 @@
   // Save posts "SAVETRANS"; the code-behind answers CloseTransPage('T') when the transition is kept
   function HideProcessWindow() { }
   function CloseTransPage(r) { if (parent != window && parent.CloseTransPage) parent.CloseTransPage(r); }
+  // Mandatory indexes "...": WFMandatoryIndex picks a profile's indexes ("<profile>♠<ids>", kept in hdnMadatoryIndex)
+  function OpenMandatoryIndex() { _GeneralWindowNoRefresh.SetHeaderText('Mandatory indexes'); _GeneralWindowNoRefresh.SetContentUrl('WFMandatoryIndex.aspx?SELVAL=' + encodeURIComponent(document.getElementById('hdnMadatoryIndex').value)); _GeneralWindowNoRefresh.Show(); }
+  function SetMandatoryIndex(v) { document.getElementById('hdnMadatoryIndex').value = v; _GeneralWindowNoRefresh.Hide(); }
 </script></head>
 <body>
 <form id="form1" runat="server">
@@ -27,7 +30,7 @@
   <asp:UpdatePanel ID="UpdatePanel2" runat="server" UpdateMode="Conditional" OnUnload="UP_Unload"><ContentTemplate>
     <dx:ASPxLabel ID="ASPxLabel2" runat="server" Text="Actions" /> <uc:WFActions ID="dvTransAction" runat="server" />
     <dx:ASPxLabel ID="ASPxLabel9" runat="server" />
-    <dx:ASPxCheckBox ID="chkSelectIndex" runat="server" Text="Mandatory indexes" /> <dx:ASPxButton ID="btnSetIndex" runat="server" Text="..." AutoPostBack="false" />
+    <dx:ASPxCheckBox ID="chkSelectIndex" runat="server" Text="Mandatory indexes" ClientSideEvents-CheckedChanged="function(s,e){ btnSetIndex.SetEnabled(s.GetChecked()); if (!s.GetChecked()) document.getElementById('hdnMadatoryIndex').value = ''; }" /> <dx:ASPxButton ID="btnSetIndex" runat="server" ClientInstanceName="btnSetIndex" Text="..." AutoPostBack="false" ClientSideEvents-Click="function(s,e){ OpenMandatoryIndex(); }" />
     <dx:ASPxCheckBox ID="chkReqComments" runat="server" Text="Comments required" />
     <dx:ASPxCheckBox ID="chkReqPwd" runat="server" Text="Password required" />
     <dx:ASPxCheckBox ID="chkDigitallySign" runat="server" Text="Digitally sign" ClientSideEvents-CheckedChanged="function(s,e){ btnConfigure.SetEnabled(s.GetChecked()); }" /> <dx:ASPxButton ID="btnConfigure" runat="server" ClientInstanceName="btnConfigure" Text="Configure" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ _GeneralWindowNoRefresh.SetContentUrl('WFDigitalSignSetup.aspx'); _GeneralWindowNoRefresh.Show(); }" />

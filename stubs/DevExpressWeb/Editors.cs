@@ -128,7 +128,26 @@ namespace DevExpress.Web
     public partial class ASPxTextBox : ASPxTextBoxBase { }
 
     public class EditButton { public string Text { get; set; } public bool Visible { get; set; } = true; }
-    public class ASPxButtonEditBase : ASPxTextBoxBase { public List<EditButton> Buttons { get; } = new List<EditButton>(); }
+    public class ASPxButtonEditBase : ASPxTextBoxBase
+    {
+        public List<EditButton> Buttons { get; } = new List<EditButton>();
+        // its buttons beside the box (a visible one raises the client ButtonClick with its index, also on a read-only box)
+        protected override void Render(HtmlTextWriter writer)
+        {
+            base.Render(writer);
+            string name = ClientInstanceName ?? ClientID, handler = ClientSideEvents.ButtonClick;
+            for (int i = 0; i < Buttons.Count; i++)
+            {
+                if (!Buttons[i].Visible) continue;
+                writer.AddAttribute(HtmlTextWriterAttribute.Type, "button");
+                if (!ClientVisible) writer.AddStyleAttribute(HtmlTextWriterStyle.Display, "none");
+                if (!string.IsNullOrEmpty(handler)) writer.AddAttribute(HtmlTextWriterAttribute.Onclick, "(" + handler + ")(window['" + name + "'] || { name: '" + name + "' }, { buttonIndex: " + i + ", processOnServer: false });");
+                writer.RenderBeginTag(HtmlTextWriterTag.Button);
+                writer.WriteEncodedText(Buttons[i].Text ?? "...");
+                writer.RenderEndTag();
+            }
+        }
+    }
     public class ASPxButtonEdit : ASPxButtonEditBase { }
 
     public class ASPxMemo : ASPxTextEdit

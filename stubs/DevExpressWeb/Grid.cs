@@ -353,8 +353,16 @@ namespace DevExpress.Web
         public Control FindRowCellTemplateControl(int visibleIndex, GridViewDataColumn column, string id)
         {
             GridViewDataItemTemplateContainer c;
-            if (column == null) { foreach (var kv in cells) if (kv.Key.StartsWith(visibleIndex + "|")) { var f = kv.Value.FindControl(id); if (f != null) return f; } return null; }
-            return cells.TryGetValue(visibleIndex + "|" + column.Index, out c) ? c.FindControl(id) : null;
+            if (column == null) { foreach (var kv in cells) if (kv.Key.StartsWith(visibleIndex + "|")) { var f = FindIn(kv.Value, id); if (f != null) return f; } return null; }
+            return cells.TryGetValue(visibleIndex + "|" + column.Index, out c) ? FindIn(c, id) : null;
+        }
+        // also a control given a new ID after it was first looked up (Mono's FindControl keeps the names it read first)
+        static Control FindIn(Control cell, string id)
+        {
+            var f = cell.FindControl(id);
+            if (f != null) return f;
+            foreach (Control k in cell.Controls) { if (string.Equals(k.ID, id, StringComparison.OrdinalIgnoreCase)) return k; if (!(k is INamingContainer) && (f = FindIn(k, id)) != null) return f; }
+            return null;
         }
         public Control FindHeaderTemplateControl(GridViewColumn column, string id) { GridViewHeaderTemplateContainer h; return column != null && headers.TryGetValue(column, out h) ? h.FindControl(id) : null; }
         public Control FindEditFormTemplateControl(string id) { return editForm?.FindControl(id); }

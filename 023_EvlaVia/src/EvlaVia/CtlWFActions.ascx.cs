@@ -466,20 +466,20 @@ namespace EvlaVia
             // that several copies of this control on one page call their own script functions.
             uniqueKey = Guid.NewGuid().ToString("N");
 
-            // The flag and section lists and the client handler names are set only on the first
-            // load.
+            // The client handler names carry this request's key, as the control's script does, so
+            // they are set on every load; the flag and section lists only on the first.
+            btnCopyTo.ClientSideEvents.ButtonClick = "CopyToButtonClick_" + uniqueKey;
+            btnMoveTo.ClientSideEvents.ButtonClick = "CopyToButtonClick_" + uniqueKey;
+            btnExportTo.ClientSideEvents.ButtonClick = "CopyToButtonClick_" + uniqueKey;
+            btnShortcut.ClientSideEvents.ButtonClick = "CopyToButtonClick_" + uniqueKey;
+            btnRelatewith.ClientSideEvents.ButtonClick = "CopyToButtonClick_" + uniqueKey;
+            btnSetIndex.ClientSideEvents.ButtonClick = "CopyToButtonClick_" + uniqueKey;
+            cbPnlMenu.ClientSideEvents.EndCallback = "cbPnlMenu_OnEndCallback_" + uniqueKey;
+            ContextDyamicFields.ClientSideEvents.ItemClick = "ContextMenuItemClick_" + uniqueKey;
+            ContextDyamicFields.ClientSideEvents.ItemMouseOver = "ContextMenuMouseover_" + uniqueKey;
+            btnRename.ClientSideEvents.ButtonClick = "CopyToButtonClick_" + uniqueKey;
             if (!IsPostBack)
             {
-                btnCopyTo.ClientSideEvents.ButtonClick = "CopyToButtonClick_" + uniqueKey;
-                btnMoveTo.ClientSideEvents.ButtonClick = "CopyToButtonClick_" + uniqueKey;
-                btnExportTo.ClientSideEvents.ButtonClick = "CopyToButtonClick_" + uniqueKey;
-                btnShortcut.ClientSideEvents.ButtonClick = "CopyToButtonClick_" + uniqueKey;
-                btnRelatewith.ClientSideEvents.ButtonClick = "CopyToButtonClick_" + uniqueKey;
-                btnSetIndex.ClientSideEvents.ButtonClick = "CopyToButtonClick_" + uniqueKey;
-                cbPnlMenu.ClientSideEvents.EndCallback = "cbPnlMenu_OnEndCallback_" + uniqueKey;
-                ContextDyamicFields.ClientSideEvents.ItemClick = "ContextMenuItemClick_" + uniqueKey;
-                ContextDyamicFields.ClientSideEvents.ItemMouseOver = "ContextMenuMouseover_" + uniqueKey;
-                btnRename.ClientSideEvents.ButtonClick = "CopyToButtonClick_" + uniqueKey;
                 DBOperation.clsSQLDBOperation objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
                 DataTable dtFlag = objDB.cmdDataTable("SELECT FLGNAME,FLAGIMAGEID,FLAGID FROM FLAGMASTER ORDER BY FLGNAME");
