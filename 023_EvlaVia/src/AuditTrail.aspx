@@ -18,13 +18,13 @@
     <asp:HiddenField ID="HDNMODE" runat="server" /><asp:HiddenField ID="HDNFFID" runat="server" />
     <dx:ASPxButton ID="btnShowAuditTrail" runat="server" Text="Show" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('gvEvent','');}" />
   </dx:ASPxRoundPanel>
-  <dx:ASPxGridViewExporter ID="exporter" runat="server" />
+  <dx:ASPxGridViewExporter ID="exporter" runat="server" GridViewID="gvEvent" />
   <dx:ASPxRoundPanel ID="rpnlGrdEvent" runat="server" HeaderText="Events">
     <dx:PanelContent ID="pnlGridContent" runat="server">
       <dx:ASPxGridView ID="gvEvent" runat="server" OnCustomCallback="gvEvent_CustomCallback" OnHtmlRowPrepared="gvEvent_HtmlRowPrepared" OnHtmlDataCellPrepared="gvEvent_HtmlDataCellPrepared" OnDataBinding="gvEvent_DataBinding" />
     </dx:PanelContent>
   </dx:ASPxRoundPanel>
-  <dx:ASPxMenu ID="mnuExporter" runat="server" AutoPostBack="true" OnItemClick="mnuExporter_ItemClick"><Items><dx:MenuItem Name="PDF" Text="PDF" /><dx:MenuItem Name="XLS" Text="XLS" /><dx:MenuItem Name="XLSX" Text="XLSX" /><dx:MenuItem Name="RTF" Text="RTF" /><dx:MenuItem Name="CSV" Text="CSV" /></Items></dx:ASPxMenu>
+  <dx:ASPxMenu ID="mnuExporter" runat="server" AutoPostBack="true" OnItemClick="mnuExporter_ItemClick"><Items><dx:MenuItem Name="TIPDF" Text="PDF" /><dx:MenuItem Name="TIXLS" Text="XLS" /><dx:MenuItem Name="TIXLSX" Text="XLSX" /><dx:MenuItem Name="TIRTF" Text="RTF" /><dx:MenuItem Name="TICSV" Text="CSV" /></Items></dx:ASPxMenu>
   <dx:ASPxButton ID="btnClose" runat="server" Text="Close" AutoPostBack="false" />
   <dx:ASPxPopupControl ID="WinDocBrowser" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
 </form>

@@ -25,9 +25,10 @@ namespace DevExpress.Web
         List<string[]> Rows()
         {
             var g = GridView;
+            int count = g.VisibleRowCount;   // binds a grid not yet bound in this post-back, which brings back its columns
             var cols = g.Columns.OfType<GridViewDataColumn>().Where(c => c.Visible).ToList();
             var rows = new List<string[]> { cols.Select(c => c.Caption ?? c.FieldName).ToArray() };
-            for (int i = 0; i < g.VisibleRowCount; i++) rows.Add(cols.Select(c => Convert.ToString(g.GetRowValues(i, c.FieldName))).ToArray());
+            for (int i = 0; i < count; i++) rows.Add(cols.Select(c => Convert.ToString(g.GetRowValues(i, c.FieldName))).ToArray());
             return rows;
         }
         void Write(string ext, string contentType, string body)
@@ -37,6 +38,8 @@ namespace DevExpress.Web
             r.ContentType = contentType;
             r.AddHeader("Content-Disposition", "attachment; filename=" + FileName + ext);
             r.Write(body);
+            r.Flush();
+            r.SuppressContent = true;   // the page is not drawn after it (under Mono's host End does not stop the page)
             r.End();
         }
         string Html()
