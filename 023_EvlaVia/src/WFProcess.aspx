@@ -65,7 +65,7 @@
   <asp:HiddenField ID="HdnFileIDs" runat="server" />
   <asp:HiddenField ID="HdnAddedFileNames" runat="server" />
   <asp:HiddenField ID="HdnRemovedFileNames" runat="server" />
-  <dx:ASPxUploadControl ID="ASPxUploadControl1" runat="server" OnFileUploadComplete="UploadControl_FileUploadComplete" />
+  <dx:ASPxUploadControl ID="ASPxUploadControl1" runat="server" OnFileUploadComplete="UploadControl_FileUploadComplete" onchange="__doPostBack('', '');" ClientSideEvents-FileUploadComplete="function(s,e){ if (e.isValid) __doPostBack('', 'AttachFiles##' + e.callbackData); else alert(e.errorText); }" />
   <asp:HiddenField ID="hdnPasswordRequired" runat="server" />
   <asp:HiddenField ID="hdnDigitallySign" runat="server" />
   <asp:HiddenField ID="hdnblnFoundPDF" runat="server" />

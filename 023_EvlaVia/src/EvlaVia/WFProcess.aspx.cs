@@ -1807,7 +1807,7 @@ namespace EvlaVia
         {
             try
             {
-                var filePath = Server.MapPath(string.Format("{0}\\{1}\\{2}", HttpContext.Current.Request.ApplicationPath, "Upload", e.UploadedFile.FileName));
+                var filePath = Server.MapPath(string.Format("{0}/{1}/{2}", HttpContext.Current.Request.ApplicationPath, "Upload", e.UploadedFile.FileName));
                 e.UploadedFile.SaveAs(filePath);                
                 UploadingUtils.RemoveFileWithDelay(e.UploadedFile.FileName, filePath, 60);
                 e.CallbackData = e.UploadedFile.FileName + "|" + filePath + "|" + Guid.NewGuid().ToString() + "♠";

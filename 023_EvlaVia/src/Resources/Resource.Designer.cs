@@ -1221,7 +1221,7 @@ namespace Resources {
         }
         
         /// <summary>
-        ///   Looks up a localized string similar to Delete To.
+        ///   Looks up a localized string similar to Delegated To.
         /// </summary>
         internal static string clsGrid_WFCap_DeleteeTo {
             get {
@@ -1266,7 +1266,7 @@ namespace Resources {
         }
         
         /// <summary>
-        ///   Looks up a localized string similar to Initiated By.
+        ///   Looks up a localized string similar to Initiated On.
         /// </summary>
         internal static string clsGrid_WFCap_Initiated {
             get {
@@ -1293,7 +1293,7 @@ namespace Resources {
         }
         
         /// <summary>
-        ///   Looks up a localized string similar to Reflink Doc.
+        ///   Looks up a localized string similar to Reference Documents.
         /// </summary>
         internal static string clsGrid_WFCap_RefDoc {
             get {
@@ -7888,7 +7888,7 @@ namespace Resources {
         }
         
         /// <summary>
-        ///   Looks up a localized string similar to Completed Document.
+        ///   Looks up a localized string similar to Completed By.
         /// </summary>
         internal static string WF_Cap_CompletedBy {
             get {
