@@ -10,6 +10,11 @@
 <script type="text/javascript">
   function cmbWF_SelectedIndexChanged(s, e) { __doPostBack('', 'UpdateGrid##' + s.value); }
   function btnOK_Click(s, e) { if (window.parent && window.parent !== window && window.parent.HideProcessWindow) window.parent.HideProcessWindow(); else window.close(); }
+  // an attachment icon (a step's reference documents, an action's attached ones) lists its documents in MnuGrid
+  // (cbPnlMenu's callback fills it); a click on one downloads it. The icon's click is not its row's (no selection).
+  function AttachmentMenu(s, kind) { if (window.event) window.event.stopPropagation(); if (/attachment\.png$/.test(s.GetMainElement().src)) cbPnlMenu.PerformCallback(kind + '_WFATTACHMENT##' + s.cp_JSPROP); }
+  function ImageClick(s, e) { AttachmentMenu(s, 'M'); }
+  function DetailImageClick(s, e) { AttachmentMenu(s, 'D'); }
   // the labels' texts the server leaves in hdnLableValue (its values by the labels' ids)
   window.onload = function () {
     var f = document.getElementById('hdnLableValue'), v = f && f.value ? JSON.parse(f.value) : {};
@@ -32,14 +37,17 @@
   <dx:ASPxLabel ID="ASPxLabel2" runat="server" Text="Managers" /> <dx:ASPxLabel ID="lblManagers" runat="server" /><br />
   <dx:ASPxLabel ID="ASPxLabel7" runat="server" Text="Watchers" /> <dx:ASPxLabel ID="lblWatchers" runat="server" />
   <asp:UpdatePanel ID="UPMainTabs" runat="server" UpdateMode="Conditional"><ContentTemplate>
-    <dx:ASPxGridView ID="Master_gvWFhistory" runat="server" KeyFieldName="PROCESSID" OnDataBinding="Master_gvWFhistory_DataBinding" OnHtmlDataCellPrepared="Master_gvWFhistory_HtmlDataCellPrepared" />
+    <dx:ASPxGridView ID="Master_gvWFhistory" runat="server" KeyFieldName="PROCESSID" OnDataBinding="Master_gvWFhistory_DataBinding" OnHtmlDataCellPrepared="Master_gvWFhistory_HtmlDataCellPrepared">
+      <%-- each step's actions (who, when, the transition, the comment, the documents attached) below it --%>
+      <Templates><DetailRow><dx:ASPxGridView ID="Detail_gvWFhistory" runat="server" KeyFieldName="USERACTIONID" OnBeforePerformDataSelect="GrdWorkFlowDetail_BeforePerformDataSelect" OnDataBound="Detail_gvWFhistory_DataBound" /></DetailRow></Templates>
+    </dx:ASPxGridView>
   </ContentTemplate></asp:UpdatePanel>
   <dx:ASPxHiddenField ID="hdnLableValue" runat="server" />
   <dx:ASPxGridViewExporter ID="exporter" runat="server" GridViewID="Master_gvWFhistory" />
   <dx:ASPxMenu ID="mnuExporter" runat="server" OnItemClick="mnuExporter_ItemClick"><Items><dx:MenuItem Name="TIPDF" Text="PDF" /><dx:MenuItem Name="TIXLS" Text="XLS" /></Items></dx:ASPxMenu>
   <dx:ASPxButton ID="btnOK" runat="server" Text="OK" AutoPostBack="false"><ClientSideEvents Click="btnOK_Click" /></dx:ASPxButton>
-  <dx:ASPxCallbackPanel ID="cbPnlMenu" runat="server" OnCallback="cbPnlMenu_Callback">
-    <dx:ASPxPopupMenu ID="MnuGrid" runat="server" />
+  <dx:ASPxCallbackPanel ID="cbPnlMenu" runat="server" OnCallback="cbPnlMenu_Callback" ClientSideEvents-EndCallback="function(s,e){ if (s.cp_JSPROP == 'WFATTACHMENT') MnuGrid.Show(); }">
+    <dx:ASPxPopupMenu ID="MnuGrid" runat="server" ClientSideEvents-ItemClick="function(s,e){ window.open('DownloadFile.aspx?FLID=' + encodeURIComponent(e.item.name) + '&amp;EVENT=3', '_blank'); }" />
   </dx:ASPxCallbackPanel>
 </form>
 </body>

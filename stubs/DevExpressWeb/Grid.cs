@@ -102,7 +102,7 @@ namespace DevExpress.Web
     public class GridViewEditingSettings { public int EditFormColumnCount { get; set; } = 2; public GridViewEditingMode Mode { get; set; } public GridViewBatchEditSettings BatchEditSettings { get; } = new GridViewBatchEditSettings(); }
     public class GridViewPagerSettings { public int PageSize { get; set; } = 10; public PagerMode Mode { get; set; } }
     public enum PagerMode { ShowPager, ShowAllRecords, EndlessPaging }
-    public class GridViewTemplates { public ITemplate EditForm { get; set; } }
+    public class GridViewTemplates { public ITemplate EditForm { get; set; } public ITemplate DetailRow { get; set; } }
     public class GridViewStyles { public AppearanceStyle Header { get; } = new AppearanceStyle(); public AppearanceStyle Cell { get; } = new AppearanceStyle(); public AppearanceStyle AlternatingRow { get; } = new AppearanceStyle(); public AppearanceStyle AlternatingRowCell { get; } = new AppearanceStyle(); public AppearanceStyle Indent { get; } = new AppearanceStyle(); public AppearanceStyle IndentWithButton { get; } = new AppearanceStyle(); }
 
     public class GridViewColumnCollection : Collection<GridViewColumn>
@@ -476,6 +476,7 @@ namespace DevExpress.Web
                     cell.RenderEndTag(writer);
                 }
                 tr.RenderEndTag(writer);
+                RenderDetailRow(writer, table.Rows.GetRowIndex(tr) - (Settings.ShowColumnHeaders ? 1 : 0), cols.Count);   // GridState.cs
             }
             table.RenderEndTag(writer);
             if (IsEditing && editForm != null) editForm.RenderControl(writer);

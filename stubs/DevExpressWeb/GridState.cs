@@ -4,6 +4,8 @@
 // templates are made again by the page's binding.
 using System;
 using System.Collections.Generic;
+using System.Linq;
+using System.Web.UI;
 using System.Web.UI.WebControls;
 
 namespace DevExpress.Web
@@ -28,9 +30,47 @@ namespace DevExpress.Web
         protected override void OnPreRender(EventArgs e)
         {
             if (savedColumns != null && !boundThisRequest && handsData && Columns.Count == 0) RestoreColumns();   // unless the page made its columns again itself
+            // a detail grid asks its page for its rows (BeforePerformDataSelect, by its master row's key) and binds
+            if (!boundThisRequest && BeforePerformDataSelect != null)
+            {
+                BeforePerformDataSelect(this, EventArgs.Empty);
+                DataBind();
+                // the templates its DataBound handler gives its columns are made now, so that their controls show as controls
+                if (rows.Count > 0 && Columns.Any(c => c.DataItemTemplate != null && !cells.ContainsKey("0|" + c.Index))) CreateTemplates();
+            }
             if (!boundThisRequest) EnsureBound();
             base.OnPreRender(e);
             if (IsEditing) EnsureEditForm();
+            if (Templates.DetailRow != null) CreateDetailRows();
+        }
+        // The master-detail grid: each data row is followed by its detail row, made from Templates.DetailRow (shown
+        // expanded); a grid inside it gets the row's key (GetMasterRowKeyValue).
+        public event EventHandler BeforePerformDataSelect;
+        readonly Dictionary<int, Control> details = new Dictionary<int, Control>();
+        void CreateDetailRows()
+        {
+            foreach (var d in details.Values) Controls.Remove(d);
+            details.Clear();
+            for (int i = 0; i < VisibleRowCount; i++)
+            {
+                var cont = new GridViewDetailRowTemplateContainer { ID = "detail" + i, KeyValue = GetRowValues(i, KeyFieldName), VisibleIndex = i };
+                Templates.DetailRow.InstantiateIn(cont);
+                SetMasterKey(cont, cont.KeyValue);
+                details[i] = cont;
+                Controls.Add(cont);   // made at the grid's PreRender: its controls catch up to it (a grid inside binds there)
+            }
+        }
+        static void SetMasterKey(Control c, object key)
+        {
+            foreach (Control x in c.Controls) { if (x is ASPxGridView g) g.MasterKeyValue = key; SetMasterKey(x, key); }
+        }
+        void RenderDetailRow(HtmlTextWriter writer, int row, int columns)
+        {
+            Control cont;
+            if (row < 0 || !details.TryGetValue(row, out cont)) return;
+            writer.Write("<tr class=\"dxgvDetailRow\"><td colspan=\"" + Math.Max(1, columns) + "\">");
+            cont.RenderControl(writer);
+            writer.Write("</td></tr>");
         }
         protected override object SaveViewState()
         {
@@ -63,4 +103,5 @@ namespace DevExpress.Web
             }
         }
     }
+    public class GridViewDetailRowTemplateContainer : Control, INamingContainer { public object KeyValue { get; set; } public int VisibleIndex { get; set; } }
 }

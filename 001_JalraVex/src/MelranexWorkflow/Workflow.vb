@@ -651,6 +651,10 @@ Namespace MelranexWorkflow
                 StepName = objStep.STEPNAME
                 UserFullname = CStr(objDB.cmdExecuteScalar("SELECT USERNAME FROM USERMASTER WHERE USERID='" & Replace(ActionBy, "'", "''") & "'", True) & "")
                 ActionBy_Log = UserFullname
+                ' the attached documents' names, ♠-separated as the histories read them
+                If (AttachDocsName_Log & "") = "" AndAlso (AttachDocsID & "") <> "" Then
+                    AttachDocsName_Log = String.Join(ChrW(9824), (AttachDocsID & "").Split(","c).Select(Function(id) CStr(QueryTable("SELECT FILENAME FROM CONTAINER WHERE FILEID=@F", "F", id.Trim).Rows.Cast(Of DataRow).Select(Function(r) r(0)).FirstOrDefault() & "")))
+                End If
                 SaveObject("WFUSERACTIONS", "UserActionID", Me, GetType(IWFuserActions), SaveMode.Insert)
                 Execute("INSERT INTO WFUSERACTIONS_LOG (USERACTIONID,PROCESSID,TRANSITIONNAME,ACTIONBY,ACTIONDATE,COMMENTS,ATTACHDOCSID,ATTACHDOCSNAME) VALUES (@U,@P,@T,@B,@D,@C,@A,@AN)",
                         "U", UserActionID, "P", ProcessID, "T", TransitionName_Log, "B", ActionBy_Log, "D", ActionDate, "C", Comments, "A", AttachDocsID, "AN", AttachDocsName_Log)
