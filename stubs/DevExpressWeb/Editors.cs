@@ -470,7 +470,7 @@ namespace DevExpress.Web
 
     public class ASPxCheckBox : ASPxEdit
     {
-        public string Text { get; set; }
+        public string Text { get { return ViewState["t"] as string; } set { ViewState["t"] = value; } }   // a caption the page gives it stays across post-backs
         public object ValueChecked { get; set; } = true;
         public object ValueUnchecked { get; set; } = false;
         public object ValueGrayed { get; set; }

@@ -29,7 +29,7 @@ namespace DevExpress.Web
         protected override void OnInit(EventArgs e) { base.OnInit(e); CustomCallback += EditCommand; TakeFocusedRow(); }
         protected override void OnPreRender(EventArgs e)
         {
-            if (savedColumns != null && !boundThisRequest && handsData && Columns.Count == 0) RestoreColumns();   // unless the page made its columns again itself
+            if (savedColumns != null && !boundThisRequest && Columns.Count == 0) RestoreColumns();   // unless the page made its columns again itself (a grid whose rows were kept shows them under them)
             // a detail grid asks its page for its rows (BeforePerformDataSelect, by its master row's key) and binds
             if (!boundThisRequest && BeforePerformDataSelect != null)
             {
