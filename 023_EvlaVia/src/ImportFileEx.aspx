@@ -71,7 +71,9 @@ function AttachChosenFiles(input) {
   <dx:ASPxButton ID="btnApplytoAll" runat="server" Text="Apply to all" OnClick="BtnApplyToAll_Click" />
   <dx:ASPxButton ID="BtnImport" runat="server" Text="Import" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('','ValidateProfileProperties');}" />
   <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(){OnCloseClick('false');}" />
-  <asp:UpdatePanel ID="UPFiles" runat="server" UpdateMode="Conditional"><ContentTemplate>
+  <%-- the file list stands outside its update panel: a row's Remove posts the whole page back, as its other post-backs do
+       (a partial update would leave the panel's editors without their client set-up, the profile list showing a profile) --%>
+  <asp:UpdatePanel ID="UPFiles" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxGridView ID="GrdAttachments" runat="server" KeyFieldName="FILEQUEUEID" AutoGenerateColumns="false" OnHtmlRowCreated="GrdAttachments_HtmlRowCreated">
     <ClientSideEvents FocusedRowChanged="function(){__doPostBack('','SelectFile');}" />
     <SettingsBehavior AllowSelectSingleRowOnly="true" />
@@ -82,7 +84,6 @@ function AttachChosenFiles(input) {
       </DataItemTemplate></dx:GridViewDataTextColumn>
     </Columns>
   </dx:ASPxGridView>
-  </ContentTemplate></asp:UpdatePanel>
   <uc:ModalUpdateProgress ID="ModalUpdateProgress1" runat="server" />
   <dx:ASPxPopupControl ID="WinMessage" runat="server">
     <dx:PopupControlContentControl ID="PopupControlContentControl9" runat="server"></dx:PopupControlContentControl></dx:ASPxPopupControl>

@@ -1176,8 +1176,9 @@ namespace EvlaVia
                     //Delete the row
                     dsImportFiles.Tables["IMPORTFILES"].Rows[RemoveIndex].Delete();
 
-                    //Delete the table
-                    dsImportFiles.Tables.Remove(FileQueueID);
+                    //Delete the table (a file with no profile has none)
+                    if (dsImportFiles.Tables.Contains(FileQueueID))
+                        dsImportFiles.Tables.Remove(FileQueueID);
 
                     if (dsImportFiles.Tables.Contains(FileQueueID + "_Ext"))
                     {
