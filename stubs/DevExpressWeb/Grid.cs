@@ -194,7 +194,7 @@ namespace DevExpress.Web
         readonly Dictionary<string, GridViewDataItemTemplateContainer> cells = new Dictionary<string, GridViewDataItemTemplateContainer>();
         readonly Dictionary<GridViewColumn, GridViewHeaderTemplateContainer> headers = new Dictionary<GridViewColumn, GridViewHeaderTemplateContainer>();
         Control editForm;
-        public ASPxGridView() { Columns = new GridViewColumnCollection { Grid = this }; Selection = new GridViewSelection(this); }
+        public ASPxGridView() { Columns = new GridViewColumnCollection { Grid = this }; Selection = new GridViewSelection(this); Load += BindForRowPostBack; }
         object dataSource;
         // a grid bound again in a post-back makes its automatic columns as its DataBinding handler hands it the data
         // (the handler reads them next: Main's GrdShare_DataBinding)

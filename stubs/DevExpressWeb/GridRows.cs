@@ -33,6 +33,19 @@ namespace DevExpress.Web
             boundNow = true;   // its rows are here: the post-back does not bind it again (ClientApi.cs)
             CreateTemplates();
         }
+        /// <summary>The click of an image button in one of its rows finds the button: a grid that keeps no rows (its page
+        /// hands it its data) binds itself at its Load, after the page's, before the page raises the click, as the real
+        /// grid makes its rows again from its cache.</summary>
+        void BindForRowPostBack(object sender, System.EventArgs e)
+        {
+            if (Page == null || !Page.IsPostBack) return;
+            var columns = Columns.Where(c => c.DataItemTemplate != null).Select(c => c.Index).ToList();
+            if (columns.Count == 0) return;
+            // the names of its cells' controls (CreateTemplates: "cell<row>_<column>$...", in the grid's naming container)
+            var inRows = new System.Text.RegularExpressions.Regex("^" + System.Text.RegularExpressions.Regex.Escape(NamingContainer is System.Web.UI.Page ? "" : NamingContainer.UniqueID + "$")
+                + "cell[0-9]+_(" + string.Join("|", columns) + ")\\$");
+            if (Page.Request.Form.AllKeys.Any(k => k != null && k.EndsWith(".x") && inRows.IsMatch(k))) EnsureBound();
+        }
         /// <summary>The row templates' editors made by a binding in the middle of a post-back take the values the browser
         /// posted for them, as those the grid kept would have.</summary>
         void LoadPostedCells()
