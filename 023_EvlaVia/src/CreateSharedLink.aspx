@@ -5,7 +5,22 @@
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>Shared link</title><link rel="stylesheet" href="css/site.css" />
-<script type="text/javascript">function CloseSharedWindow() { if (parent && parent !== window && parent.CloseSharedWindow) parent.CloseSharedWindow(); }</script></head>
+<script type="text/javascript">function CloseSharedWindow() { if (parent && parent !== window && parent.CloseSharedWindow) parent.CloseSharedWindow(); }
+  // Add more: the documents picked in the document browser (its Select hands them to AddDocs) join the link ("ADDMORE##ids")
+  function AddMoreDocs() { window.open('DocumentBrowser.aspx?openmode=3', 'DocBrowser', 'width=700,height=560'); }
+  function AddDocs(ids) { if (ids) __doPostBack('', 'ADDMORE##' + ids); }
+  // the files' count after a file is added or removed; with a PDF among them the PDF watermark can be chosen (an enforced one stays chosen)
+  function UpdateFileCount(text, pdf) {
+    var update = function () {
+      btnFileCount.SetText(text);
+      var enforced = JSON.parse(document.getElementById('hfWatermark').value || '{}').ENFORCEWATERMARK == 'TRUE';
+      if (pdf == 'True') { chkWatermarkPDF.SetEnabled(!enforced); if (enforced) chkWatermarkPDF.SetChecked(true); }
+      else if (pdf == 'False') { chkWatermarkPDF.SetChecked(false); chkWatermarkPDF.SetEnabled(false); txtWatermarkpdf.SetEnabled(false); }
+    };
+    if (document.readyState == 'loading') document.addEventListener('DOMContentLoaded', update); else update();
+  }
+  function ShowMessage(text) { alert(text); }
+</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
@@ -34,7 +49,7 @@
     <tr><td colspan="2">
       <dx:ASPxButton ID="btnShare" runat="server" Text="Share" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('','SHARE##');}" />
       <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(){CloseSharedWindow();}" /></td></tr>
-    <tr id="tr7" runat="server"><td colspan="2"><dx:ASPxButton ID="btnAddMore" runat="server" Text="Add more" AutoPostBack="false" /></td></tr>
+    <tr id="tr7" runat="server"><td colspan="2"><dx:ASPxButton ID="btnAddMore" runat="server" Text="Add more" AutoPostBack="false" ClientSideEvents-Click="function(){AddMoreDocs();}" /></td></tr>
     <tr id="tr8" runat="server"><td colspan="2">
       <asp:UpdatePanel ID="UPFiles" runat="server" UpdateMode="Conditional"><ContentTemplate>
         <dx:ASPxGridView ID="GrdAttachments" runat="server" KeyFieldName="FILEQUEUEID" OnDataBinding="GrdMain_DataBinding">

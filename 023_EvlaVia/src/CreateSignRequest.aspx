@@ -18,6 +18,16 @@
     __doPostBack('GRDRecep', 'INSERTROW|RecptName=' + encodeURIComponent(n) + '&RecptEmail=' + encodeURIComponent(m));
   }
   function CloseRequestWindow() { if (parent && parent !== window && parent.CloseSignRequestWindow) parent.CloseSignRequestWindow(); }
+  // Files: the request's file list is shown, with Add more, and stays so across the page's post-backs (hdnfldAddMore's Addmore)
+  function ShowFiles() {
+    var h = document.getElementById('hdnfldAddMore'), v = JSON.parse(h.value || '{}'); v.Addmore = 'true'; h.value = JSON.stringify(v);
+    document.getElementById('tdLeft').style.width = '63%'; document.getElementById('tdRight').style.width = '37%';
+    GrdAttachments.SetVisible(true); btnAddMore.SetVisible(true);
+  }
+  // Add more: the PDF files picked in the document browser (its Select hands them to AddDocs) join the request ("ADDMORE##ids")
+  function AddMoreDocs() { window.open('DocumentBrowser.aspx?openmode=3&filter=2', 'DocBrowser', 'width=700,height=560'); }
+  function AddDocs(ids) { if (ids) __doPostBack('', 'ADDMORE##' + ids); }
+  function UpdateFileCount(text) { var update = function () { btnFileCount.SetText(text); }; if (document.readyState == 'loading') document.addEventListener('DOMContentLoaded', update); else update(); }
 </script></head>
 <body>
 <form id="form1" runat="server">
@@ -27,7 +37,7 @@
     <td id="tdLeft" runat="server">
       <asp:UpdatePanel ID="UPRecep" runat="server" UpdateMode="Conditional"><ContentTemplate>
       <table>
-        <tr id="tr1" runat="server"><td>Files</td><td><dx:ASPxButton ID="btnFileCount" runat="server" AutoPostBack="false" /></td></tr>
+        <tr id="tr1" runat="server"><td>Files</td><td><dx:ASPxButton ID="btnFileCount" runat="server" AutoPostBack="false" ClientSideEvents-Click="function(){ShowFiles();}" /></td></tr>
         <tr id="tr2" runat="server"><td><dx:ASPxLabel ID="ASPxLabel1" runat="server" Text="Template" /></td>
           <td><dx:ASPxComboBox ID="cmbtemplates" runat="server" ClientSideEvents-SelectedIndexChanged="function(s){__doPostBack('','LoadTemplate#'+s.value);}" />
               <dx:ASPxButton ID="btnDelTemplate" runat="server" Text="Delete template" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('','DELETETEMPLATE'+document.getElementById('cmbtemplates').value);}" /></td></tr>
@@ -60,7 +70,7 @@
     </td>
     <td id="tdRight" runat="server">
       <table>
-        <tr id="tr7" runat="server"><td><dx:ASPxButton ID="btnAddMore" runat="server" Text="Add more" AutoPostBack="false" /></td></tr>
+        <tr id="tr7" runat="server"><td><dx:ASPxButton ID="btnAddMore" runat="server" Text="Add more" AutoPostBack="false" ClientSideEvents-Click="function(){AddMoreDocs();}" /></td></tr>
         <tr id="tr8" runat="server"><td>
           <asp:UpdatePanel ID="UPFiles" runat="server" UpdateMode="Conditional"><ContentTemplate>
             <dx:ASPxGridView ID="GrdAttachments" runat="server" KeyFieldName="FILEQUEUEID" OnDataBinding="GrdMain_DataBinding">
