@@ -49,6 +49,9 @@ Partial Public Module MainModule
             objUserDefaults = New JalraVex.MelranexUserSettings.UserSettings(strUserId, JalraVex.MelranexUserSettings.UserSettings.UseAt.Client)
             strDownloadPath = Path.Combine(CStr(objUserDefaults.GetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.TemporaryLocation, Path.GetTempPath())), "Melranex")
             ArrListExtension = New ArrayList
+            ' the icon keys (GetIconIDX) and their picker, which each window's file and folder lists add to
+            IconArrayMain = New ArrayList
+            iconCombo = New DevExpress.XtraEditors.Repository.RepositoryItemImageComboBox
             FillOfficeExtention()
             FillGDPictureSupoortedExtensions()
             FillAutoStampData()

@@ -359,7 +359,7 @@ Partial Public Class frmgdpict_scanner
                                         Exit Sub
                                     Else
                                         trvLocation.SetFocusedNode(tempnode)
-                                        trvLocation.FocusedNode.SetValue(0, Trim(Replace(strdispname, "'", "''")))
+                                        trvLocation.FocusedNode.SetValue(0, Trim(strdispname))
                                         trvLocation.OptionsBehavior.Editable = False
                                         trvLocation.Columns.Item(1).OptionsColumn.AllowEdit = False
                                         trvLocation.Columns.Item(0).OptionsColumn.AllowEdit = False
@@ -390,7 +390,7 @@ Partial Public Class frmgdpict_scanner
                                         If objdb.cmdExecuteScalar("SELECT COUNT(*) FROM FOLDERSTRUCTURE WHERE FOLDERHEADER='" & SECFOLDID.ToString().Replace("'", "''") & "' AND UPPER(FOLDERNAME) ='" & Trim(tempnode.GetDisplayText(0).Replace("'", "''").ToUpper()) & "' AND FOLDERDELETEFLAG ='N' AND FOLDERID <> '" & IO.Path.GetFileName(tempnode.GetDisplayText(1)).Replace("'", "''") & "'", False) > 0 Then
                                             XtraMessageBox.Show(Message("A23") & " " & tempnode.GetDisplayText(0) & " " & Message("A7"), strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Information)
                                             trvLocation.SetFocusedNode(tempnode)
-                                            trvLocation.FocusedNode.SetValue(0, Trim(Replace(strdispname, "'", "''")))
+                                            trvLocation.FocusedNode.SetValue(0, Trim(strdispname))
                                             trvLocation.OptionsBehavior.Editable = True
                                             Exit Sub
                                         Else

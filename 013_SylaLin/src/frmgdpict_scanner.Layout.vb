@@ -944,6 +944,9 @@ Partial Class frmgdpict_scanner
         place(Me.Label3, 8, 194, 80, My.Resources.Resources.Section_Cap_Name)
         place(Me.lkpSimSection, 90, 192, 222, Nothing)
         place(Me.mruSrchFldr, 8, 220, 304, Nothing)
+        ' the folder search box's buttons: Search (the first, which also drops down the recent searches) and Clear, shown
+        ' after a search in the Search button's place
+        Me.mruSrchFldr.Properties.Buttons.AddRange(New DevExpress.XtraEditors.Controls.EditorButton() {New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Search, "Search"), New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Clear, "Clear") With {.Visible = False}})
         Me.Label18.AutoSizeMode = DevExpress.XtraEditors.LabelAutoSizeMode.None
         Dim pnlImport As New Panel With {.Dock = DockStyle.Bottom, .Height = 36}
         Me.btnSimImport.SetBounds(8, 5, 100, 26)
@@ -956,6 +959,20 @@ Partial Class frmgdpict_scanner
         ' the folder tree's panel, which profile-based filing hides
         Me.pnltree.Dock = DockStyle.Fill
         Me.pnltree.Controls.Add(Me.trvLocation)
+        ' the folder search's results, shown in the folder tree's place: each folder's name and the path it is in
+        Me.trvtop.Columns.AddRange(New DevExpress.XtraTreeList.Columns.TreeListColumn() {Me.FNAME, Me.FPATH, Me.FOLID})
+        Me.FNAME.FieldName = "FNAME"
+        Me.FNAME.Caption = "Folder"
+        Me.FNAME.Visible = True
+        Me.FPATH.FieldName = "FPATH"
+        Me.FPATH.Caption = "Path"
+        Me.FPATH.Visible = True
+        Me.FOLID.FieldName = "FOLID"
+        Me.FOLID.Caption = "FOLID"
+        Me.trvtop.Dock = DockStyle.Fill
+        Me.trvtop.OptionsBehavior.Editable = False
+        Me.trvtop.Visible = False
+        Me.pnltree.Controls.Add(Me.trvtop)
         Me.PanelLeft.Controls.Add(Me.pnltree)
         Me.PanelLeft.Controls.Add(Me.PropProfSim)
         Me.PanelLeft.Controls.Add(pnlImport)

@@ -226,6 +226,28 @@ namespace DevExpress.XtraTreeList
         {
             var c = Columns.VisibleFirst();
             n.TN.Text = c == null ? Convert.ToString(n.values.Count > 0 ? n.GetValue(0) : "") : n.GetDisplayText(c);
+            if (DrawMode == TreeViewDrawMode.Normal && ShownColumns().Count > 1) DrawMode = TreeViewDrawMode.OwnerDrawText;
+        }
+        List<TreeListColumn> ShownColumns() => Columns.Cast<TreeListColumn>().Where(c => c.Visible).OrderBy(c => c.VisibleIndex).ToList();
+        // A tree of more than one shown column shows each node's cells side by side, as the real tree list does: the first
+        // column's from the node's indent, each other at its column's place (the columns share the width under AutoWidth).
+        protected override void OnDrawNode(DrawTreeNodeEventArgs e)
+        {
+            base.OnDrawNode(e);
+            var n = Wrap(e.Node); var cols = ShownColumns();
+            if (n == null || cols.Count < 2 || e.Bounds.IsEmpty) { e.DrawDefault = true; return; }
+            int w = ClientSize.Width, total = Math.Max(1, cols.Sum(c => c.Width)), x = 0;
+            float scale = OptionsView.AutoWidth ? (float)w / total : 1f;
+            bool sel = (e.State & TreeNodeStates.Selected) != 0;
+            using (var back = new SolidBrush(sel ? SystemColors.Highlight : BackColor))
+                e.Graphics.FillRectangle(back, e.Bounds.X, e.Bounds.Y, Math.Max(0, w - e.Bounds.X), e.Bounds.Height);
+            for (int i = 0; i < cols.Count; i++)
+            {
+                int cw = (int)(cols[i].Width * scale), left = i == 0 ? e.Bounds.X : x, right = i == cols.Count - 1 ? w : x + cw;
+                if (right > left) TextRenderer.DrawText(e.Graphics, n.GetDisplayText(cols[i]), Font, new Rectangle(left, e.Bounds.Y, right - left, e.Bounds.Height),
+                    sel ? SystemColors.HighlightText : ForeColor, TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis | TextFormatFlags.NoPrefix);
+                x += cw;
+            }
         }
         void LoadData()
         {
@@ -281,8 +303,10 @@ namespace DevExpress.XtraTreeList
         {
             base.OnBeforeExpand(e); var n = Wrap(e.Node); if (n == null) return;
             var a = new BeforeExpandEventArgs(n); BeforeExpand?.Invoke(this, a); e.Cancel = !a.CanExpand;
-            // A node marked HasChildren whose expand loaded none shows no empty row, as on the real tree list.
-            if (n.Nodes.Count == 0 && e.Node.Nodes.Count == 1 && e.Node.Nodes[0].Tag == TreeListNode.Placeholder) e.Node.Nodes.RemoveAt(0);
+            // A node marked HasChildren whose expand loaded none shows no empty row, as on the real tree list, and stays
+            // collapsed: Mono's TreeView would keep it expanded with no child and raise no BeforeExpand at its next expand (a
+            // folder made in it then showed the empty row, not its name)
+            if (n.Nodes.Count == 0 && e.Node.Nodes.Count == 1 && e.Node.Nodes[0].Tag == TreeListNode.Placeholder) { e.Node.Nodes.RemoveAt(0); e.Cancel = true; }
         }
         protected override void OnAfterCollapse(TreeViewEventArgs e) { base.OnAfterCollapse(e); var n = Wrap(e.Node); if (n != null) AfterCollapse?.Invoke(this, new NodeEventArgs(n)); }
         protected override void OnMouseDown(MouseEventArgs e) { var n = GetNodeAt(e.X, e.Y); if (n != null && (e.Button == MouseButtons.Right || e.Button == MouseButtons.Left)) SelectedNode = n; base.OnMouseDown(e); }
