@@ -111,6 +111,8 @@ Partial Public Class frmAddFileFolder
         Try
             Dim ov As New OpenVault.frmOpenvault(strUserId, "SCAN", "", False, "*.msg", "DV", False, OpenVault.frmOpenvault.OpenVaultCallFrom.None)
             ov.TopMost = True
+            ' the dialog's New folder opens the New folder dialog (openDLGSMB_NewCabinetFolder)
+            openDLGSMB = ov
             If ov.ShowDialog = Windows.Forms.DialogResult.Cancel Then
                 ov.Dispose()
                 Exit Sub

@@ -285,10 +285,13 @@ namespace DevExpress.XtraBars
                     }
             };
         }
-        public void BeginInit() => init++;
-        public void EndInit() { if (--init <= 0) { init = 0; Relayout(); } }
+        public void BeginInit() { init++; loading++; }
+        public void EndInit() { if (loading > 0) loading--; EndUpdate(); }
         public void BeginUpdate() => init++;
-        public void EndUpdate() => EndInit();
+        public void EndUpdate() { if (--init <= 0) { init = 0; Relayout(); } }
+        // between BeginInit and EndInit (a designer's InitializeComponent) the items raise no change events
+        int loading;
+        public bool IsLoading => loading > 0;
         public void ForceInitialize() => Relayout();
 
 

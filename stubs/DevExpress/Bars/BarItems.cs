@@ -277,7 +277,8 @@ namespace DevExpress.XtraBars
                 if (Equals(this.value, value)) return;
                 this.value = value;
                 foreach (var v in views) if (v is ToolStripControlHost h && h.Control is DevExpress.XtraEditors.BaseEdit be) be.EditValue = value; else if (v is ToolStripControlHost h2) h2.Control.Text = value?.ToString();
-                EditValueChanged?.Invoke(this, EventArgs.Empty);
+                // the value a designer gives it while its manager loads is no change
+                if (!(Manager?.IsLoading ?? false)) EditValueChanged?.Invoke(this, EventArgs.Empty);
             }
         }
         public int EditHeight { get; set; }
