@@ -26,9 +26,9 @@ namespace DevExpress.Web
         protected override void OnInit(EventArgs e)
         {
             base.OnInit(e);
-            if (Page != null && Page.IsPostBack) Load(Page.Request.Form[UniqueID]);
+            if (Page != null && Page.IsPostBack) LoadPosted(Page.Request.Form[UniqueID]);
         }
-        void Load(string posted)
+        void LoadPosted(string posted)
         {
             if (loaded || posted == null) return;
             loaded = true;
@@ -39,7 +39,7 @@ namespace DevExpress.Web
         protected override bool LoadPostData(string postDataKey, System.Collections.Specialized.NameValueCollection postCollection)
         {
             bool changed = base.LoadPostData(postDataKey, postCollection);
-            Load(Value);
+            LoadPosted(Value);
             return changed;
         }
         protected override void OnPreRender(EventArgs e)
