@@ -6,6 +6,7 @@
 <head runat="server"><title>Audit trail</title><link rel="stylesheet" href="css/site.css" /><script type="text/javascript">function HideProcessWindow() { }</script></head>
 <body>
 <form id="form1" runat="server">
+  <asp:ScriptManager ID="ScriptManager1" runat="server" />
   <dx:ASPxRoundPanel ID="rpnlAuditTrail" runat="server" HeaderText="Audit trail">
     <table id="tblCriteria" runat="server">
       <tr><td><dx:ASPxCheckBox ID="chkDate" runat="server" Text="Date" AutoPostBack="true" OnCheckedChanged="chkDate_CheckedChanged" /></td>
