@@ -283,7 +283,7 @@ namespace EvlaVia
 
                         if (blnEditInMelranex == false)
                         {
-                            src_document = Common.GetBytesFromFile(PathInFolder(HttpContext.Current.Server.MapPath(HttpContext.Current.Request.ApplicationPath + @"\Upload"), FileFolderName));
+                            src_document = Common.GetBytesFromFile(PathInFolder(HttpContext.Current.Server.MapPath(HttpContext.Current.Request.ApplicationPath + "/Upload"), FileFolderName));
                             ParameterName.Add("DOCUMENT");
                             ParameterValue.Add(src_document);
                             ParameterType.Add(SqlDbType.VarBinary);
@@ -407,7 +407,7 @@ namespace EvlaVia
                                 System.Nullable<Int32> PageCount = 0;
                                 if (Common.CanOpenbyGDPictureViewer(Path.GetExtension(FileFolderName)))
                                 {
-                                    byte[] bytThumbnail = Common.CreateThumbnailNew(PathInFolder(HttpContext.Current.Server.MapPath(HttpContext.Current.Request.ApplicationPath + @"\Upload"), FileFolderName), 170, 220, ref PageCount, 1);
+                                    byte[] bytThumbnail = Common.CreateThumbnailNew(PathInFolder(HttpContext.Current.Server.MapPath(HttpContext.Current.Request.ApplicationPath + "/Upload"), FileFolderName), 170, 220, ref PageCount, 1);
                                     if (bytThumbnail != null)
                                     {
                                         ParameterValue.Add(bytThumbnail);
@@ -479,21 +479,21 @@ namespace EvlaVia
                                     if (canOpen == ViewerType.RTF)
                                     {
                                         DevExpress.XtraRichEdit.RichEditDocumentServer rtfsource = new DevExpress.XtraRichEdit.RichEditDocumentServer();
-                                        rtfsource.LoadDocument(PathInFolder(HttpContext.Current.Server.MapPath(HttpContext.Current.Request.ApplicationPath + @"\Upload"), FileFolderName));
+                                        rtfsource.LoadDocument(PathInFolder(HttpContext.Current.Server.MapPath(HttpContext.Current.Request.ApplicationPath + "/Upload"), FileFolderName));
                                         rtfsource.ExportToPdf(targetStream);
                                         rtfsource.Dispose();
                                     }
                                     else if (canOpen == ViewerType.SpreadSheet)
                                     {
                                         DevExpress.Spreadsheet.Workbook sssource = new DevExpress.Spreadsheet.Workbook();
-                                        sssource.LoadDocument(PathInFolder(HttpContext.Current.Server.MapPath(HttpContext.Current.Request.ApplicationPath + @"\Upload"), FileFolderName));
+                                        sssource.LoadDocument(PathInFolder(HttpContext.Current.Server.MapPath(HttpContext.Current.Request.ApplicationPath + "/Upload"), FileFolderName));
                                         sssource.ExportToPdf(targetStream);
                                         sssource.Dispose();
                                     }
                                     else if (canOpen == ViewerType.PDF)
                                     {
                                         GdPictureImaging TmpGdpicture = new GdPictureImaging();
-                                        int tmpImageID = TmpGdpicture.CreateGdPictureImageFromFile(PathInFolder(HttpContext.Current.Server.MapPath(HttpContext.Current.Request.ApplicationPath + @"\Upload"), FileFolderName));
+                                        int tmpImageID = TmpGdpicture.CreateGdPictureImageFromFile(PathInFolder(HttpContext.Current.Server.MapPath(HttpContext.Current.Request.ApplicationPath + "/Upload"), FileFolderName));
                                         TmpGdpicture.SaveAsPDF(tmpImageID, targetStream, false, "", "", "", "", "Melranex");
                                         TmpGdpicture.ReleaseGdPictureImage(tmpImageID);
                                         TmpGdpicture.Dispose();
@@ -676,9 +676,9 @@ namespace EvlaVia
                         ParameterSize.Add(8);
 
                         objDBOperation.storeProcedureNonQuery("CHECKIN_FILEFOLDER", ParameterName, ParameterValue, ParameterDirec, ref ParameterOut, ParameterType, ParameterSize);
-                        if (System.IO.File.Exists(PathInFolder(HttpContext.Current.Server.MapPath(HttpContext.Current.Request.ApplicationPath + @"\Upload"), FileFolderName)))
+                        if (System.IO.File.Exists(PathInFolder(HttpContext.Current.Server.MapPath(HttpContext.Current.Request.ApplicationPath + "/Upload"), FileFolderName)))
                         {
-                            System.IO.File.Delete(PathInFolder(HttpContext.Current.Server.MapPath(HttpContext.Current.Request.ApplicationPath + @"\Upload"), FileFolderName));
+                            System.IO.File.Delete(PathInFolder(HttpContext.Current.Server.MapPath(HttpContext.Current.Request.ApplicationPath + "/Upload"), FileFolderName));
                         }
                         if (blnKeepCheckoutFile == false)
                         {

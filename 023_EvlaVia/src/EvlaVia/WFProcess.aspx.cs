@@ -1456,6 +1456,19 @@ namespace EvlaVia
                                 }
                             }
                         }
+                        if ((from m in (List<WFStepTransitions>)ViewState["WFTRANS"] where m.TRANSID == TrnasID select m).ToList()[0].TRANSCONVERTTOPDF)
+                        {
+                            string[] strDocName = ((WFInstance)ViewState["WFINSTANCE"]).DocNames_Log.Split(new string[] { "♠" }, StringSplitOptions.None).ToArray();
+                            short r = 0;
+                            foreach (string strID in ((WFInstance)ViewState["WFINSTANCE"]).DocIDs.Split(new[] { "," }, StringSplitOptions.None).ToList())
+                            {
+                                if (strID.StartsWith("FL") && Common.CanConvertPDFWhileCheckIn(strDocName[r]))
+                                {
+                                    Common.CreatePDFVersion(Common.ConvertPDFModule.WorkflowListing, strID, strDocName[r]);
+                                }
+                                r++;
+                            }
+                        }
                         blnDone = objUserAction.SaveUserAction(WFAssignType.Byuser, Convert.ToInt16(hdnWFProcess["objWFInstance.InstanceID"]), WFCompletion_Cancel_Type.None, hdnWFProcess["objWFInstance.CurrentStep"].ToString(), PartiAttachment.GetItemList, NextStepParti.GetItemList);
                         ResetInstance(Convert.ToInt32(hdnWFProcess["objWFInstance.InstanceID"]));
                     }
