@@ -323,12 +323,8 @@ namespace DevExpress.Web
             var i = Items.FindByValue(text);
             Value = i != null ? i.Value : string.IsNullOrEmpty(text) ? null : text;
         }
-        public override bool LoadPostData(string postDataKey, NameValueCollection postCollection)
-        {
-            bool changed = base.LoadPostData(postDataKey, postCollection);
-            if (changed) SelectedIndexChanged?.Invoke(this, EventArgs.Empty);
-            return changed;
-        }
+        // raised with the page's other change events, after its Load (as the real list raises it)
+        public override void RaisePostDataChangedEvent() { base.RaisePostDataChangedEvent(); SelectedIndexChanged?.Invoke(this, EventArgs.Empty); }
         protected override void RenderContents(HtmlTextWriter writer)
         {
             foreach (var i in ShownItems)

@@ -20,26 +20,12 @@ namespace DevExpress.Web
         public void Clear() { values.Clear(); }
         public int Count { get { return values.Count; } }
 
-        // the posted values are read as the field comes into the page, so that a value the page's handlers set or remove
-        // before the field's own post data is loaded (a combo box's SelectedIndexChanged, raised as its data loads) stays
-        bool loaded;
-        protected override void OnInit(EventArgs e)
-        {
-            base.OnInit(e);
-            if (Page != null && Page.IsPostBack) LoadPosted(Page.Request.Form[UniqueID]);
-        }
-        void LoadPosted(string posted)
-        {
-            if (loaded || posted == null) return;
-            loaded = true;
-            values.Clear();
-            if (posted != "")
-                foreach (var kv in new JavaScriptSerializer().Deserialize<Dictionary<string, object>>(posted)) values[kv.Key] = kv.Value;
-        }
         protected override bool LoadPostData(string postDataKey, System.Collections.Specialized.NameValueCollection postCollection)
         {
             bool changed = base.LoadPostData(postDataKey, postCollection);
-            LoadPosted(Value);
+            values.Clear();
+            if (!string.IsNullOrEmpty(Value))
+                foreach (var kv in new JavaScriptSerializer().Deserialize<Dictionary<string, object>>(Value)) values[kv.Key] = kv.Value;
             return changed;
         }
         protected override void OnPreRender(EventArgs e)
