@@ -506,6 +506,14 @@ namespace DevExpress.XtraEditors
         protected override IList ItemList => Properties.Items;
         protected override object ItemValue(int i) => Properties.Items[i].Value;
         public object Value { get => EditValue; set => EditValue = value; }
+        // its value is one of its items' values however it is picked: text in its box takes the value of the item it names (an
+        // item's text is no value of the editor's), and text that names no item leaves the value as it was
+        protected override void OnBoxTextChanged()
+        {
+            if (Properties.TextEditStyle != TextEditStyles.Standard) return;
+            foreach (var i in Properties.Items)
+                if (string.Equals(i.Description, box.Text, StringComparison.CurrentCultureIgnoreCase)) { var old = SelectedIndex; ChangeEditValue(i.Value, true); if (old != SelectedIndex) RaiseSelected(); return; }
+        }
     }
 
 

@@ -230,6 +230,15 @@ namespace DevExpress.XtraGrid.Views.Grid
                     TextRenderer.DrawText(e.Graphics, blank.Sign, e.CellStyle.Font, e.CellBounds, blank.Disabled ? SystemColors.GrayText : sel ? e.CellStyle.SelectionForeColor : e.CellStyle.ForeColor, TextFormatFlags.HorizontalCenter | TextFormatFlags.VerticalCenter | TextFormatFlags.NoPadding);
                     return;
                 }
+                // a cell of a text column whose own editor is a check editor (CustomRowCellEdit) shows a check box, as its editor draws it
+                if (e.RowIndex >= 0 && !(d.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn) && EditorFor(e.RowIndex, col, false) is RepositoryItemCheckEdit ce)
+                {
+                    e.Paint(e.CellBounds, e.PaintParts & ~DataGridViewPaintParts.ContentForeground); e.Handled = true;
+                    var st = ce.StateOf(GetRowCellValue(e.RowIndex, col)); int n = 13, y = e.CellBounds.Y + (e.CellBounds.Height - n) / 2;
+                    int x = ce.GlyphAlignment == HorzAlignment.Center ? e.CellBounds.X + (e.CellBounds.Width - n) / 2 : ce.GlyphAlignment == HorzAlignment.Far ? e.CellBounds.Right - n - 4 : e.CellBounds.X + 4;
+                    ControlPaint.DrawCheckBox(e.Graphics, x, y, n, n, ButtonState.Flat | (st == CheckState.Checked ? ButtonState.Checked : st == CheckState.Indeterminate ? ButtonState.Checked | ButtonState.Inactive : ButtonState.Normal));
+                    return;
+                }
                 if (e.RowIndex < 0)
                 {
                     if (CustomDrawColumnHeader == null) return;
@@ -258,6 +267,9 @@ namespace DevExpress.XtraGrid.Views.Grid
                 e.ToolTipText = Columns.ForDgv(d.Columns[e.ColumnIndex])?.Caption ?? "";
             };
             d.ClientSizeChanged += (s, e) => FitColumns();
+            // and again as the rows come to need the vertical scroll bar (Mono's table keeps its client size then): the last column
+            // ends beside the bar, not under it, so no sideways scrolling hides a cell's right end (its editor's buttons)
+            foreach (var v in d.Controls.OfType<VScrollBar>()) v.VisibleChanged += (s, e) => FitColumns();
             d.Scroll += (s, e) => { if (GridControl?.MainViewCore != this) return; if (e.ScrollOrientation == ScrollOrientation.HorizontalScroll) LeftCoordChanged?.Invoke(this, EventArgs.Empty); };
             d.RowPrePaint += (s, e) =>
             {

@@ -138,6 +138,19 @@ namespace DevExpress.XtraGrid.Views.Base
             if (c.Cancel || col == null || !(EditorFor(h, col, true) is RepositoryItemPictureEdit item)) return;
             Dgv.BeginInvoke(new Action(() => { using (var ed = item.CreateEditor()) { ed.EditValue = GetRowCellValue(h, col); item.RaiseClick(ed); } }));
         }
+        // A check editor that CustomRowCellEdit gives one cell of a text column (a row's own editor) has no check box cell of the
+        // table's: a click ticks or clears it, as the real check editor takes the click that opens it, and its CheckedChanged sees
+        // the new state as the open editor's.
+        void ClickCheck(int h, GridColumn col, RepositoryItemCheckEdit ce)
+        {
+            var c = new CancelEventArgs(); ShowingEditor?.Invoke(this, c);
+            if (c.Cancel || col == null || !col.OptionsColumn.AllowEdit) return;
+            CloseInplace(true);
+            var v = ce.StateOf(GetRowCellValue(h, col)) == CheckState.Checked ? ce.ValueUnchecked : ce.ValueChecked;
+            SetRowCellValue(h, col, v);
+            var ed = ce.CreateEditor(); ed.EditValue = v; editor = ed; editRow = h; editCol = col;
+            try { ce.RaiseCheckedChanged(ed); } finally { editor = null; ed.Dispose(); }
+        }
         internal void CloseInplace(bool post)
         {
             var ed = editor; if (ed == null || closing) return;
@@ -364,10 +377,11 @@ namespace DevExpress.XtraGrid.Views.Base
                 // a column the code made uneditable after it was bound (OptionsColumn.AllowEdit) opens no editor
                 if (col != null && !col.OptionsColumn.AllowEdit) { e.Cancel = true; return; }
                 var item = c.Cancel ? null : EditorFor(e.RowIndex, col, true);
-                if (item == null || item is RepositoryItemCheckEdit) return;
-                e.Cancel = true; int r = e.RowIndex; var at = click; d.BeginInvoke(new Action(() => ShowInplace(r, col, item, at)));
+                if (item == null || item is RepositoryItemCheckEdit && d.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn) return;
+                // a check editor given to one cell of a text column is ticked by a click (ClickCheck), not edited as text
+                e.Cancel = true; if (item is RepositoryItemCheckEdit) return; int r = e.RowIndex; var at = click; d.BeginInvoke(new Action(() => ShowInplace(r, col, item, at)));
             };
-            d.CellClick += (s, e) => { if (GridControl?.MainViewCore == this && e.RowIndex >= 0 && e.ColumnIndex >= 0 && !d.ReadOnly && !d.Columns[e.ColumnIndex].ReadOnly && !(d.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn)) { if (d.Columns[e.ColumnIndex] is DataGridViewImageColumn) ClickPicture(e.RowIndex, Columns.ForDgv(d.Columns[e.ColumnIndex])); else { click = d.PointToClient(Control.MousePosition); d.BeginEdit(true); click = null; } } };
+            d.CellClick += (s, e) => { if (GridControl?.MainViewCore == this && e.RowIndex >= 0 && e.ColumnIndex >= 0 && !d.ReadOnly && !d.Columns[e.ColumnIndex].ReadOnly && !(d.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn)) { if (d.Columns[e.ColumnIndex] is DataGridViewImageColumn) ClickPicture(e.RowIndex, Columns.ForDgv(d.Columns[e.ColumnIndex])); else if (EditorFor(e.RowIndex, Columns.ForDgv(d.Columns[e.ColumnIndex]), true) is RepositoryItemCheckEdit ce) ClickCheck(e.RowIndex, Columns.ForDgv(d.Columns[e.ColumnIndex]), ce); else { click = d.PointToClient(Control.MousePosition); d.BeginEdit(true); click = null; } } };
             d.CurrentCellChanged += (s, e) => { if (editor != null) CloseInplace(true); };
             d.EditingControlShowing += (s, e) => { if (GridControl?.MainViewCore == this) ShownEditor?.Invoke(this, EventArgs.Empty); };
             d.Scroll += (s, e) => { if (editor != null) CloseInplace(true); };
