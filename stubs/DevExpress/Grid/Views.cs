@@ -144,11 +144,12 @@ namespace DevExpress.XtraGrid.Views.Base
         void ClickCheck(int h, GridColumn col, RepositoryItemCheckEdit ce)
         {
             var c = new CancelEventArgs(); ShowingEditor?.Invoke(this, c);
-            if (c.Cancel || col == null || !col.OptionsColumn.AllowEdit) return;
+            if (c.Cancel || col == null || !col.OptionsColumn.AllowEdit || ce.ReadOnly) return;
             CloseInplace(true);
             var v = ce.StateOf(GetRowCellValue(h, col)) == CheckState.Checked ? ce.ValueUnchecked : ce.ValueChecked;
             SetRowCellValue(h, col, v);
-            var ed = ce.CreateEditor(); ed.EditValue = v; editor = ed; editRow = h; editCol = col;
+            var ed = ce.CreateEditor(); ce.LockEvents(); try { ed.EditValue = v; } finally { ce.UnLockEvents(); }
+            editor = ed; editRow = h; editCol = col;
             try { ce.RaiseCheckedChanged(ed); } finally { editor = null; ed.Dispose(); }
         }
         internal void CloseInplace(bool post)
