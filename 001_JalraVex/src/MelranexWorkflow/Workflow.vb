@@ -673,6 +673,16 @@ Namespace MelranexWorkflow
                     Execute("UPDATE WFINSTANCEMASTER SET COMPLETED=1,COMPLETEDDATE=GETDATE(),COMPLETIONTYPE=@TYPE,COMPLETEDBY=@BY WHERE INSTANCEID=@I",
                             "TYPE", CompletionType, "BY", ActionBy, "I", InstanceID)
                     Execute("UPDATE WFINSTANCEMASTER_LOG SET COMPLETED=1,COMPLETEDDATE=GETDATE(),COMPLETEDBY=@BY WHERE INSTANCEID=@I", "BY", ActionBy, "I", InstanceID)
+                    ' the next workflow (STARTNEXTWF, a WFID) starts on the instance's documents at its first step, as a trigger starts one,
+                    ' triggered (BackToBack) by this workflow's name and started by the user who completed it
+                    If (objTrans.STARTNEXTWF & "").Trim <> "" Then
+                        Dim dtNext As DataTable = QueryTable("SELECT TOP 1 S.STEPID,I.DOCIDS,I.DOCNAMES_LOG,I.WFNAME_LOG FROM WFSTEPS S INNER JOIN WFINSTANCEMASTER I ON I.INSTANCEID=@I WHERE S.WFID=@W ORDER BY S.ORDERNO",
+                                                             "I", InstanceID, "W", objTrans.STARTNEXTWF.Trim)
+                        If dtNext.Rows.Count > 0 Then
+                            objDB.storeProcedureNonQuery("WF_STARTINSTANCE", New ArrayList From {"WFID", "STEPID", "DOCIDS", "DOCNAMES", "TRIGGERTYPE", "TRIGGEREDBY", "BY"},
+                                New ArrayList From {objTrans.STARTNEXTWF.Trim, dtNext.Rows(0)("STEPID"), dtNext.Rows(0)("DOCIDS"), dtNext.Rows(0)("DOCNAMES_LOG"), CInt(WFTriggerType.BackToBack), dtNext.Rows(0)("WFNAME_LOG"), UserFullname})
+                        End If
+                    End If
                 Else
                     Dim objNext As New WFSteps(objTrans.MOVESTOSTEP)
                     Dim objDetails As New WFinstanceDetails With {
