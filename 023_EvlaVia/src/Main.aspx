@@ -76,7 +76,7 @@
   <dx:ASPxButton ID="btnShowHideSR" runat="server" Text="Show/hide" />
   <asp:UpdatePanel ID="UPMainTabs" runat="server" UpdateMode="Conditional" OnUnload="UPMainTabs_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxGridViewExporter ID="gvExporter" runat="server" />
-  <dx:ASPxGridView ID="GrdMain" runat="server" OnDataBound="GrdMain_DataBound" OnCustomCallback="GrdMain_CustomCallback" OnHtmlDataCellPrepared="GrdMain_HtmlDataCellPrepared" OnHtmlRowCreated="GrdMain_HtmlRowCreated" OnHtmlRowPrepared="GrdMain_HtmlRowPrepared" OnCustomColumnSort="GrdMain_CustomColumnSort" OnInit="GrdMain_Init" OnDataBinding="GrdMain_DataBinding" />
+  <dx:ASPxGridView ID="GrdMain" runat="server" KeyFieldName="ID" OnDataBound="GrdMain_DataBound" OnCustomCallback="GrdMain_CustomCallback" OnHtmlDataCellPrepared="GrdMain_HtmlDataCellPrepared" OnHtmlRowCreated="GrdMain_HtmlRowCreated" OnHtmlRowPrepared="GrdMain_HtmlRowPrepared" OnCustomColumnSort="GrdMain_CustomColumnSort" OnInit="GrdMain_Init" OnDataBinding="GrdMain_DataBinding" />
   <%-- the link lists' and the workflow lists' grids are hidden until their tree node shows them (FillGrid##) --%>
   <dx:ASPxGridView ID="GrdShare" runat="server" ClientVisible="false" KeyFieldName="TOKENID" OnHtmlDataCellPrepared="GrdShare_HtmlDataCellPrepared" OnDataBinding="GrdShare_DataBinding" />
   <dx:ASPxGridView ID="GrdWrkFlowMaster" runat="server" ClientVisible="false" KeyFieldName="INSTANCEID" OnCustomCallback="GrdWrkFlowMaster_CustomCallback" OnHtmlDataCellPrepared="GrdWrkFlowMaster_HtmlDataCellPrepared" OnDataBound="GrdWrkFlowMaster_DataBound" OnDataBinding="GrdWrkFlowMaster_DataBinding" />

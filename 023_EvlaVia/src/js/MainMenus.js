@@ -5,7 +5,8 @@
 function mnuTreeID() { var k = document.getElementById('TreeMain_FK'); return k && k.value ? k.value.split('|')[0] : ''; }
 function mnuRow() { return document.querySelector('#GrdMain tr.dxgvFocusedRow'); }
 function mnuCell(field) { var r = mnuRow(), c = r && r.querySelector('td[data-field="' + field + '"]'); return c ? c.textContent : ''; }
-function mnuRowID() { return mnuCell('ID'); }
+// the focused row's ID is its key (GrdMain's KeyFieldName): the workspace's lists (favourites ...) draw no ID column
+function mnuRowID() { var r = mnuRow(); return r ? r.getAttribute('data-key') : ''; }
 // the grid's focused item, else the tree's folder (and whether it was picked in the grid: Rename reads it)
 function mnuItem() { var id = mnuRowID(); return id ? { id: id, name: mnuCell('NAME'), grid: true } : { id: mnuTreeID(), name: mnuTreeName(), grid: false }; }
 function mnuTreeName() { var a = document.querySelector('#TreeMain li.dxtlFocusedNode > a'); return a ? a.textContent : ''; }
@@ -211,7 +212,7 @@ function mnuWorkflowMenu(id, i, x, y) {
 window.addEventListener('load', function () {
   var at = JSON.parse(sessionStorage.getItem('wfMenuAt') || 'null'), row = at && window.GrdMain && GrdMain.rows()[at.i];
   sessionStorage.removeItem('wfMenuAt');
-  if (!row || (row.querySelector('td[data-field="ID"]') || {}).textContent != at.id) { sessionStorage.removeItem('wfMenuFor'); return; }
+  if (!row || row.getAttribute('data-key') != at.id) { sessionStorage.removeItem('wfMenuFor'); return; }
   sessionStorage.setItem('wfMenuFor', at.id); sessionStorage.setItem('wfMenuInst', window.callbackMain_result || '-1');
   row.querySelector('td').dispatchEvent(new MouseEvent('contextmenu', { bubbles: true, clientX: at.x, clientY: at.y }));
 });
