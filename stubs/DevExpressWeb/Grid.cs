@@ -414,8 +414,26 @@ namespace DevExpress.Web
             string[] p = (eventArgument ?? "").Split('|');
             if (p[0] == "SELECT" && p.Length > 1) { int i = int.Parse(p[1]); if (SettingsBehavior.AllowSelectSingleRowOnly) Selection.UnselectAll(); Selection.SelectRow(i); FocusedRowIndex = i; }
             else if (p[0] == "INSERTROW" && p.Length > 1) InsertRow(eventArgument.Substring(10));
+            else if (p[0] == "SORT" && p.Length > 1) SortByHeader(int.Parse(p[1]));
             else if (p[0] == "CUSTOMBUTTON" && p.Length > 2) CustomButtonCallback?.Invoke(this, new ASPxGridViewCustomButtonCallbackEventArgs { ButtonID = p[1], VisibleIndex = int.Parse(p[2]) });
             else CustomCallback?.Invoke(this, new ASPxGridViewCustomCallbackEventArgs(eventArgument));
+        }
+
+        // A header's click ("SORT|<its place among the columns drawn>"): the grid sorts by that column alone, ascending,
+        // and a second click sorts it the other way, as the real grid's headers do; the rows are read again in that order
+        // (the page's DataBinding handler hands them, its DataBound handler reads them), each pair compared by
+        // CustomColumnSort. The sort is kept with the columns across post-backs (GridState.cs).
+        bool Sortable(GridViewColumn c) => c is GridViewDataColumn d && SettingsBehavior.AllowSort && d.Settings.AllowSort != DevExpress.Utils.DefaultBoolean.False;
+        void SortByHeader(int place)
+        {
+            EnsureBound();
+            if (savedColumns != null && Columns.Count == 0) RestoreColumns();
+            var col = place < VisibleColumns.Count ? VisibleColumns[place] as GridViewDataColumn : null;
+            if (col == null || !Sortable(col)) return;
+            var order = col.SortOrder == DevExpress.Data.ColumnSortOrder.Ascending ? DevExpress.Data.ColumnSortOrder.Descending : DevExpress.Data.ColumnSortOrder.Ascending;
+            ClearSort();
+            SortBy(col, order);
+            if (handsData) DataBind(); else CreateTemplates();
         }
 
         protected override void RenderContents(HtmlTextWriter writer)
@@ -428,7 +446,21 @@ namespace DevExpress.Web
             if (Settings.ShowColumnHeaders)
             {
                 var header = new TableRow();
-                foreach (var c in cols) { header.Cells.Add(new TableHeaderCell { Text = headers.ContainsKey(c) ? "" : HttpUtility.HtmlEncode(c.Caption ?? c.FieldName ?? c.Name) }); if (c.VisibleIndex < 0) header.Cells[header.Cells.Count - 1].Style["display"] = "none"; }
+                foreach (var c in cols)
+                {
+                    header.Cells.Add(new TableHeaderCell { Text = headers.ContainsKey(c) ? "" : HttpUtility.HtmlEncode(c.Caption ?? c.FieldName ?? c.Name) });
+                    if (c.VisibleIndex < 0) header.Cells[header.Cells.Count - 1].Style["display"] = "none";
+                    else if (Sortable(c) && (c as GridViewDataColumn).SortOrder != DevExpress.Data.ColumnSortOrder.None && !headers.ContainsKey(c))
+                        header.Cells[header.Cells.Count - 1].Text += (c as GridViewDataColumn).SortOrder == DevExpress.Data.ColumnSortOrder.Ascending ? " \u25B2" : " \u25BC";   // the sort glyph
+                }
+                // a click on a sortable column's header sorts by it (SortByHeader, by its place among the columns drawn)
+                var sortable = cols.Select((c, k) => Sortable(c) && c.VisibleIndex >= 0 ? k : -1).Where(k => k >= 0).ToList();
+                if (Page != null && sortable.Count > 0)
+                {
+                    Page.ClientScript.GetPostBackEventReference(this, "");
+                    header.Attributes["onclick"] = "var h = event.target.closest('th'); if (h && [" + string.Join(",", sortable) + "].indexOf(h.cellIndex) >= 0 && !event.target.closest('input,select,textarea,a,label,button')) __doPostBack('" + UniqueID + "', 'SORT|' + h.cellIndex)";
+                    header.Style["cursor"] = "pointer";
+                }
                 table.Rows.Add(header);
             }
             if (rows.Count == 0 && !string.IsNullOrEmpty(SettingsText.EmptyDataRow))

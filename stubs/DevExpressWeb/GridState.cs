@@ -77,7 +77,7 @@ namespace DevExpress.Web
             var cols = new List<object>();
             foreach (GridViewColumn c in Columns)
                 cols.Add(new object[] { c.GetType().AssemblyQualifiedName, c.FieldName, c.Caption, c.Name, c.Visible, c.VisibleIndex, c.Width.ToString(),
-                    (c as GridViewDataColumn)?.PropertiesEdit.DisplayFormatString });
+                    (c as GridViewDataColumn)?.PropertiesEdit.DisplayFormatString, (int)((c as GridViewDataColumn)?.SortOrder ?? DevExpress.Data.ColumnSortOrder.None) });
             return new object[] { base.SaveViewState(), cols.ToArray(), EditingRowVisibleIndex, handsData ? null : SaveRows() };
         }
         protected override void LoadViewState(object state)
@@ -98,7 +98,7 @@ namespace DevExpress.Web
                 col.FieldName = (string)c[1]; col.Caption = (string)c[2]; col.Name = (string)c[3];
                 col.Visible = (bool)c[4]; if (col.Visible || (int)c[5] < 0) col.VisibleIndex = (int)c[5];   // a column hidden by -1 stays so
                 col.Width = Unit.Parse((string)c[6]);
-                if (col is GridViewDataColumn d) d.PropertiesEdit.DisplayFormatString = (string)c[7];
+                if (col is GridViewDataColumn d) { d.PropertiesEdit.DisplayFormatString = (string)c[7]; d.SortOrder = (DevExpress.Data.ColumnSortOrder)(int)c[8]; }   // its sort (a header's click) too
                 Columns.Add(col);
             }
         }
