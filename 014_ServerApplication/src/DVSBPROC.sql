@@ -1380,7 +1380,7 @@ BEGIN
 END
 GO
 -- The list of the picker, then the security rows of the listed items. INTID 3 (and 8): folders and files in folder FID;
--- 10/11: the user's favourite folders/files; 5: files checked out to the user; 12/13/14: the user's files last
+-- 1: the folders in folder FID (023's DocumentBrowser openmode 1, a folder to choose as a location); 10/11: the user's favourite folders/files; 5: files checked out to the user; 12/13/14: the user's files last
 -- created/accessed/modified (ACDATE: last access). VIEW, STARTNO and ENDNO (paging) are not used here.
 CREATE PROCEDURE FILLFOLDERFILES @INTID SMALLINT, @FID VARCHAR(10), @UID CHAR(6), @VIEW INT = 0, @STARTNO INT = NULL, @ENDNO INT = NULL
 AS
@@ -1395,6 +1395,9 @@ BEGIN
         INSERT INTO #FF SELECT FILEID, FILENAME, FILEDESC, FILEMODIFIEDDATE, SECURITYID, OWNERID, FILESIZE, NULL, '0', FOLDERID, 1, FILEACCESSEDDATE
             FROM CONTAINER WHERE FOLDERID = @FID AND FILEDELETEFLAG = 'N'
     END
+    IF @INTID = 1
+        INSERT INTO #FF SELECT FOLDERID, FOLDERNAME, FOLDERDESC, FOLDERMODIFIEDDATE, SECURITYID, OWNERID, NULL, ICONID, '0', FOLDERID, 0, FOLDERACCESSEDDATE
+            FROM FOLDERSTRUCTURE WHERE FOLDERHEADER = @FID AND FOLDERDELETEFLAG = 'N'
     -- 023 EvlaVia's public share page (ShareLink): 7 the shared file or folder FID itself, 8 what folder FID holds
     IF @INTID = 7
     BEGIN
