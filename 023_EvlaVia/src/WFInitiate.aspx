@@ -12,7 +12,8 @@
     _WinDocBrowser.SetContentUrl('AddWFUser.aspx?OPENFOR=' + openFor + '&SHOWUSER=true&ONLYUSERS=true&ITEMLIST=');
     _WinDocBrowser.Show();
   }
-  function BrowseFor(list) { var f = { UserAttachement: 'USER', WatcherAttachement: 'WATCHER', StepParti: 'PARTICIPANTS' }[list]; if (f) BrowseUsers(f); }
+  // Add under Documents opens the document picker, whose Select posts "AddDocs::<ids>::<names>::<icons>" here
+  function BrowseFor(list) { if (list == 'DocsAttachement') { _WinDocBrowser.SetContentUrl('DocumentBrowser.aspx?openmode=3'); _WinDocBrowser.Show(); return; } var f = { UserAttachement: 'USER', WatcherAttachement: 'WATCHER', StepParti: 'PARTICIPANTS' }[list]; if (f) BrowseUsers(f); }
   function AddUsers(ids, names, list) { __doPostBack('', 'AddUser::' + names.join(',') + '::' + ids.join(',') + '::' + ids.map(function () { return ''; }).join(',') + '::' + list); }
   function update_cabinet() { document.forms[0].style.display = 'none'; document.body.appendChild(document.createTextNode('The workflow is started.')); }
 </script></head>
