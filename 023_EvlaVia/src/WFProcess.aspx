@@ -16,6 +16,9 @@
   }
   function BrowseFor(list) { if (list == 'NextStepParti') BrowseUsers('PARTICIPANTS'); }
   function AddUsers(ids, names, list) { __doPostBack('', 'AddUser::' + ids.join(',') + '::' + names.join(',') + '::' + ids.map(function () { return ''; }).join(',') + '::' + list); }
+  // the history rows' attachment icon (gvNotes' IMAGE) lists its action's documents in MnuGrid (cbPnlMenu's callback fills
+  // it); a click on one downloads it. The icon's click is not its row's (no selection).
+  function ImageClick(s, e) { if (window.event) window.event.stopPropagation(); if (/attachment\.png$/.test(s.GetMainElement().src)) cbPnlMenu.PerformCallback('WFATTACHMENT##' + s.cp_JSPROP); }
   function update_cabinet() { document.forms[0].style.display = 'none'; document.body.appendChild(document.createTextNode('The step is done.')); }
   function SelectedTransition() {
     if (rdTransition.GetVisible()) return rdTransition.GetValue();
@@ -75,7 +78,9 @@
   <dx:ASPxHiddenField ID="hdnWFProcess" runat="server" />
   <dx:ASPxPopupControl ID="WinDocBrowser" runat="server" ClientInstanceName="_WinDocBrowser" HeaderText="Users" />
   <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
-  <dx:ASPxCallbackPanel ID="cbPnlMenu" runat="server" OnCallback="cbPnlMenu_Callback"><dx:ASPxPopupMenu ID="MnuGrid" runat="server" /></dx:ASPxCallbackPanel>
+  <dx:ASPxCallbackPanel ID="cbPnlMenu" runat="server" OnCallback="cbPnlMenu_Callback" ClientSideEvents-EndCallback="function(s,e){ if (s.cp_JSPROP == 'WFATTACHMENT') MnuGrid.Show(); }">
+    <dx:ASPxPopupMenu ID="MnuGrid" runat="server" ClientSideEvents-ItemClick="function(s,e){ s.Hide(); window.open('DownloadFile.aspx?FLID=' + encodeURIComponent(e.item.name) + '&amp;EVENT=3', '_blank'); }" />
+  </dx:ASPxCallbackPanel>
   <dx:ASPxPopupControl ID="ProcessTooltip" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl1" runat="server"><dx:ASPxLabel ID="lblProcessTooltip" runat="server" /></dx:PopupControlContentControl></dx:ASPxPopupControl>
   <dx:ASPxPopupControl ID="ASPxPopupControl1" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl2" runat="server">
     <dx:ASPxLabel ID="lblUploadedFiles" runat="server" /><dx:ASPxLabel ID="lblUploadedFileLength" runat="server" />

@@ -9,7 +9,8 @@
 <head runat="server"><title>Workflow history</title><link rel="stylesheet" href="css/site.css" />
 <script type="text/javascript">
   function cmbWF_SelectedIndexChanged(s, e) { __doPostBack('', 'UpdateGrid##' + s.value); }
-  function btnOK_Click(s, e) { if (window.parent && window.parent !== window && window.parent.HideProcessWindow) window.parent.HideProcessWindow(); else window.close(); }
+  // OK closes the window the history is shown in: the workflow grid's (WFProcessWindow) or a document's menu's (GeneralWindowNoRefresh)
+  function btnOK_Click(s, e) { if (window.parent && window.parent !== window && window.parent.HideProcessWindow) { window.parent.HideProcessWindow(); if (window.parent._GeneralWindowNoRefresh) window.parent._GeneralWindowNoRefresh.Hide(); } else window.close(); }
   // an attachment icon (a step's reference documents, an action's attached ones) lists its documents in MnuGrid
   // (cbPnlMenu's callback fills it); a click on one downloads it. The icon's click is not its row's (no selection).
   function AttachmentMenu(s, kind) { if (window.event) window.event.stopPropagation(); if (/attachment\.png$/.test(s.GetMainElement().src)) cbPnlMenu.PerformCallback(kind + '_WFATTACHMENT##' + s.cp_JSPROP); }
@@ -47,7 +48,7 @@
   <dx:ASPxMenu ID="mnuExporter" runat="server" OnItemClick="mnuExporter_ItemClick"><Items><dx:MenuItem Name="TIPDF" Text="PDF" /><dx:MenuItem Name="TIXLS" Text="XLS" /></Items></dx:ASPxMenu>
   <dx:ASPxButton ID="btnOK" runat="server" Text="OK" AutoPostBack="false"><ClientSideEvents Click="btnOK_Click" /></dx:ASPxButton>
   <dx:ASPxCallbackPanel ID="cbPnlMenu" runat="server" OnCallback="cbPnlMenu_Callback" ClientSideEvents-EndCallback="function(s,e){ if (s.cp_JSPROP == 'WFATTACHMENT') MnuGrid.Show(); }">
-    <dx:ASPxPopupMenu ID="MnuGrid" runat="server" ClientSideEvents-ItemClick="function(s,e){ window.open('DownloadFile.aspx?FLID=' + encodeURIComponent(e.item.name) + '&amp;EVENT=3', '_blank'); }" />
+    <dx:ASPxPopupMenu ID="MnuGrid" runat="server" ClientSideEvents-ItemClick="function(s,e){ s.Hide(); window.open('DownloadFile.aspx?FLID=' + encodeURIComponent(e.item.name) + '&amp;EVENT=3', '_blank'); }" />
   </dx:ASPxCallbackPanel>
 </form>
 </body>

@@ -1,7 +1,7 @@
 // Stand-in for DevExpress's ASPxGridView (continued): the grid keeps its columns in the view state and, on a post-back
 // that does not bind it, binds itself again before it renders (its DataBinding event hands it its data), as the grid
-// asks for its data when it needs it; the kept columns come back when the page has not made its columns again. Column
-// templates are made again by the page's binding.
+// asks for its data when it needs it; the kept columns come back when the page has not made its columns again, with
+// their cells' templates.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -35,10 +35,11 @@ namespace DevExpress.Web
             {
                 BeforePerformDataSelect(this, EventArgs.Empty);
                 DataBind();
-                // the templates its DataBound handler gives its columns are made now, so that their controls show as controls
-                if (rows.Count > 0 && Columns.Any(c => c.DataItemTemplate != null && !cells.ContainsKey("0|" + c.Index))) CreateTemplates();
             }
             if (!boundThisRequest) EnsureBound();
+            // the templates the page (or a detail grid's DataBound handler) gives its columns after binding are made now, so
+            // that their controls show as controls, with their client objects (an icon's Click)
+            if (rows.Count > 0 && Columns.Any(c => c.DataItemTemplate != null && !cells.ContainsKey("0|" + c.Index))) CreateTemplates();
             base.OnPreRender(e);
             if (IsEditing) EnsureEditForm();
             if (Templates.DetailRow != null) CreateDetailRows();
@@ -77,7 +78,7 @@ namespace DevExpress.Web
             var cols = new List<object>();
             foreach (GridViewColumn c in Columns)
                 cols.Add(new object[] { c.GetType().AssemblyQualifiedName, c.FieldName, c.Caption, c.Name, c.Visible, c.VisibleIndex, c.Width.ToString(),
-                    (c as GridViewDataColumn)?.PropertiesEdit.DisplayFormatString });
+                    (c as GridViewDataColumn)?.PropertiesEdit.DisplayFormatString, c.DataItemTemplate?.GetType().AssemblyQualifiedName });
             return new object[] { base.SaveViewState(), cols.ToArray(), EditingRowVisibleIndex, handsData ? null : SaveRows() };
         }
         protected override void LoadViewState(object state)
@@ -99,6 +100,9 @@ namespace DevExpress.Web
                 col.Visible = (bool)c[4]; if (col.Visible || (int)c[5] < 0) col.VisibleIndex = (int)c[5];   // a column hidden by -1 stays so
                 col.Width = Unit.Parse((string)c[6]);
                 if (col is GridViewDataColumn d) d.PropertiesEdit.DisplayFormatString = (string)c[7];
+                // its cells' template too (the pages' templates are made from their cells' text alone), so that a post-back
+                // draws the icons the cells showed, as the real grid's cells stay on the page through a callback
+                if (c[8] != null) try { col.DataItemTemplate = (ITemplate)Activator.CreateInstance(Type.GetType((string)c[8], true)); } catch (Exception) { }
                 Columns.Add(col);
             }
         }

@@ -496,7 +496,8 @@ Namespace MelranexWorkflow
                 WFname_Log = CStr(objDB.cmdExecuteScalar("SELECT WFNAME FROM WFMASTER WHERE WFID='" & Replace(WFID, "'", "''") & "'", True) & "")
                 CurrentStepName = objStep.STEPNAME
                 InitiateDate = Now
-                InitiatedBy_Log = TriggeredBy
+                ' the starter's name, as the log's TRIGGEREDBY and the actions' ActionBy_Log hold it (the task's history shows it)
+                InitiatedBy_Log = CStr(QueryTable("SELECT ISNULL((SELECT USERNAME FROM USERMASTER WHERE USERID=@B),@B)", "B", TriggeredBy).Rows(0)(0) & "")
                 SaveObject("WFINSTANCEMASTER", "InstanceID", Me, GetType(IWFinstanceMaster), SaveMode.Insert)
                 ' the log the history pages and reports read (WFINSTANCEMASTER_LOG)
                 Execute("INSERT INTO WFINSTANCEMASTER_LOG (INSTANCEID,WFID,WFNAME,DOCIDS,DOCNAMES,MANAGERS,WATCHERS,TRIGGERTYPE,TRIGGEREDBY,INITIATEDATE,COMMENTS) SELECT @I,@W,@N,@D,@DN,DBO.GETNAMELIST(@M),DBO.GETNAMELIST(@WA),@T,ISNULL((SELECT USERNAME FROM USERMASTER WHERE USERID=@B),@B),@DT,@C",
