@@ -154,7 +154,10 @@ document.addEventListener('change', function (x) {
   <dx:ASPxRadioButtonList ID="rdSections" runat="server" Value="0"><Items>
     <dx:ListEditItem Text="Files in the cabinet" Value="0" /><dx:ListEditItem Text="Files in its folders" Value="1" />
   </Items></dx:ASPxRadioButtonList>
-  <dx:ASPxGridView ID="gvSection" runat="server" OnHtmlRowCreated="gvSection_HtmlRowCreated" OnHtmlDataCellPrepared="gvSection_HtmlDataCellPrepared">
+  <%-- the Sections tab ("Sections" post-back) starts the cabinet's list of sections (Session dtSection), which Section.aspx's
+       Update_Section post-back fills; the grid binds again on each post-back from it, so Finish stores its rows --%>
+  <dx:ASPxButton ID="btnSectionsTab" runat="server" Text="Sections" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ __doPostBack('', 'Sections'); }" />
+  <dx:ASPxGridView ID="gvSection" runat="server" DataSource='<%# Session["dtSection"] %>' OnHtmlRowCreated="gvSection_HtmlRowCreated" OnHtmlDataCellPrepared="gvSection_HtmlDataCellPrepared">
     <Columns>
       <dx:GridViewDataTextColumn FieldName="SECTIONNAME" Caption="Section" /><dx:GridViewDataTextColumn FieldName="SECDESCRIPTION" Caption="Description" />
       <dx:GridViewDataTextColumn FieldName="COLORNO" Caption="Colour" />
@@ -165,8 +168,8 @@ document.addEventListener('change', function (x) {
   </dx:ASPxGridView>
   <dx:ASPxButton ID="cmdUpSec" runat="server" Text="Up" OnClick="cmdUpSec_Click" />
   <dx:ASPxButton ID="cmdDownSec" runat="server" Text="Down" OnClick="cmdDownSec_Click" />
-  <dx:ASPxButton ID="cmdAddSection" runat="server" Text="Add" />
-  <dx:ASPxButton ID="cmdEditSection" runat="server" Text="Edit" />
+  <dx:ASPxButton ID="cmdAddSection" runat="server" Text="Add" AutoPostBack="false" ClientSideEvents-Click="function(){window.open('Section.aspx?MODE=N', 'Section');}" />
+  <dx:ASPxButton ID="cmdEditSection" runat="server" Text="Edit" AutoPostBack="false" ClientSideEvents-Click="function(){window.open('Section.aspx?ORDNO=' + gvSection.GetFocusedRowIndex(), 'Section');}" />
   <dx:ASPxButton ID="cmdRemoveSection" runat="server" Text="Remove" OnClick="cmdRemoveSection_Click" />
   <dx:ASPxButton ID="cmdRemAllSec" runat="server" Text="Remove all" OnClick="cmdRemAllSec_Click" />
   <dx:ASPxLabel ID="lblSecSelection0" runat="server" Text=" " />

@@ -229,7 +229,7 @@ function PickedProfile() { var r = document.querySelector('#gvProfile input[name
     <dx:ASPxButton ID="cmdUpSec" runat="server" Text="Up" AutoPostBack="false" />
     <dx:ASPxButton ID="cmdDownSec" runat="server" Text="Down" AutoPostBack="false" />
     <dx:ASPxButton ID="cmdAddSection" runat="server" Text="Add Section" AutoPostBack="false" ClientSideEvents-Click="function(){window.open('Section.aspx?MODE=N', 'Section');}" />
-    <dx:ASPxButton ID="cmdEditSection" runat="server" Text="Edit Section" AutoPostBack="false" />
+    <dx:ASPxButton ID="cmdEditSection" runat="server" Text="Edit Section" AutoPostBack="false" ClientSideEvents-Click="function(){window.open('Section.aspx?ORDNO=' + gvSection.GetFocusedRowIndex(), 'Section');}" />
     <dx:ASPxButton ID="cmdRemoveSection" runat="server" Text="Remove Section" AutoPostBack="false" />
     <dx:ASPxButton ID="cmdRemAllSec" runat="server" Text="Remove all sections" AutoPostBack="false" />
     <dx:ASPxLabel ID="lblSecSelection0" runat="server" Text=" " />

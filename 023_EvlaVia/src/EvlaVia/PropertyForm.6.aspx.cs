@@ -437,6 +437,34 @@ namespace EvlaVia
                         if (strProfile != "0")
                             Exec(con, tran, "UPDATE FOLDERSTRUCTURE SET PROFID = @p0 WHERE FOLDERID = @p1", strProfile, FFID);
                     }
+
+                    // the folder's sections, when its Sections tab was loaded (LoadSectionTab): those removed (DELETEDSEC),
+                    // those added (TRANSTYPE N, or Y once edited) as NewCabinet adds them, the others in the grid's order
+                    DataTable sections = (DataTable)Session["dtSection"];
+                    if (!file && sections != null && ViewState["dsSection"] != null)
+                    {
+                        foreach (DataRow r in ((DataSet)ViewState["dsSection"]).Tables["DELETEDSEC"].Rows)
+                            Exec(con, tran, "DELETE FROM SECTION WHERE SECTIONID = @p0", r["SECTIONID"].ToString());
+                        for (int i = 0; i < sections.Rows.Count; i++)
+                        {
+                            DataRow r = sections.Rows[i];
+                            if (r["TRANSTYPE"].ToString() == "N" || r["TRANSTYPE"].ToString() == "Y")
+                                using (var cmd = new SqlCommand("ADDSECTION", con, tran) { CommandType = CommandType.StoredProcedure })
+                                {
+                                    cmd.Parameters.AddWithValue("@SECTIONNAME", r["SECTIONNAME"].ToString());
+                                    cmd.Parameters.AddWithValue("@SECTIONDESC", r["SECDESCRIPTION"]);
+                                    cmd.Parameters.AddWithValue("@SECTIONCOLOR", r["COLORNO"]);
+                                    cmd.Parameters.AddWithValue("@SECORDID", i + 1);
+                                    cmd.Parameters.AddWithValue("@SECTYPE", r["SECTYPE"]);
+                                    cmd.Parameters.AddWithValue("@FID", FFID);
+                                    cmd.Parameters.AddWithValue("@DEFAULTSECTION", r["DEFAULTSECTION"]);
+                                    cmd.ExecuteNonQuery();
+                                }
+                            else
+                                Exec(con, tran, "UPDATE SECTION SET SECTIONNAME = @p0, SECDESCRIPTION = @p1, SECCOLOR = @p2, ORDERID = @p3, DEFAULTSECTION = @p4 WHERE SECTIONID = @p5",
+                                    r["SECTIONNAME"].ToString(), r["SECDESCRIPTION"], r["COLORNO"], i + 1, r["DEFAULTSECTION"], r["SECTIONID"].ToString());
+                        }
+                    }
                     tran.Commit();
                 }
                 catch (Exception ex)
