@@ -3,7 +3,19 @@
 <%-- The audit trail: events by date, user, event kind and location, listed in gvEvent (its callback) and exported through mnuExporter. --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
-<head runat="server"><title>Audit trail</title><link rel="stylesheet" href="css/site.css" /><script type="text/javascript">function HideProcessWindow() { }</script></head>
+<head runat="server"><title>Audit trail</title><link rel="stylesheet" href="css/site.css" /><script type="text/javascript">function HideProcessWindow() { }
+// The User and Event lists open with Select All (value 0, FillUsers and FillEvents): ticking it ticks every item, unticking
+// it (all ticked) clears them, and it is ticked while every item is, so that Show (DisplayAuditResultData) reads every item.
+function AuditTrail_Lists() { return document.querySelectorAll('select[id$="lstUser"], select[id$="lstEvennt"]'); }
+document.addEventListener('DOMContentLoaded', function () { AuditTrail_Lists().forEach(function (l) { l.allWas = l.options.length > 0 && l.options[0].selected; }); });
+document.addEventListener('change', function (x) {
+  var l = x.target; if (Array.prototype.indexOf.call(AuditTrail_Lists(), l) < 0 || !l.options.length) return;
+  var all = l.options[0], rest = Array.prototype.slice.call(l.options, 1), every = rest.every(function (o) { return o.selected; });
+  if (all.selected != l.allWas) { if (all.selected || every) rest.forEach(function (o) { o.selected = all.selected; }); }
+  else all.selected = every;
+  l.allWas = all.selected;
+});
+</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />

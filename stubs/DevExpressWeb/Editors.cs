@@ -428,7 +428,23 @@ namespace DevExpress.Web
         {
             writer.AddAttribute(HtmlTextWriterAttribute.Size, "6");
             if (SelectionMode != ListEditSelectionMode.Single) writer.AddAttribute(HtmlTextWriterAttribute.Multiple, "multiple");
+            // a check column's item is ticked or cleared by a click, the others keeping theirs
+            if (SelectionMode == ListEditSelectionMode.CheckColumn)
+                writer.AddAttribute("onmousedown", "var o = event.target; if (o.tagName != 'OPTION') return; event.preventDefault(); o.selected = !o.selected; this.focus(); this.dispatchEvent(new Event('change', { bubbles: true }));");
             base.AddAttributesToRender(writer);
+        }
+        // the items ticked stay ticked after a post-back
+        protected override void RenderContents(HtmlTextWriter writer)
+        {
+            if (SelectionMode == ListEditSelectionMode.Single || Items.Count == 0) { base.RenderContents(writer); return; }
+            foreach (var i in Items)
+            {
+                writer.AddAttribute(HtmlTextWriterAttribute.Value, Convert.ToString(i.Value));
+                if (i.Selected || Convert.ToString(i.Value) == Convert.ToString(Value)) writer.AddAttribute(HtmlTextWriterAttribute.Selected, "selected");
+                writer.RenderBeginTag(HtmlTextWriterTag.Option);
+                writer.WriteEncodedText(i.Text ?? "");
+                writer.RenderEndTag();
+            }
         }
     }
 
