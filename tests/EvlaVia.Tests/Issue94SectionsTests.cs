@@ -45,9 +45,8 @@ namespace EvlaVia.Tests
         [Fact]
         public void SelectAllListsEveryEventOfEveryUserAndOneUserTickedOnlyTheirs()
         {
-            Sql("INSERT INTO USERMASTER (USERID, USERNAME) VALUES ('UR0992', 'CLERK992')");
-            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000992', 'audit992.txt', '', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x61756469, 'N')");
-            Sql("INSERT INTO AUDITEVENT (FILEID, USERID, EVENT, EVENTTIME, REMARKS) VALUES ('FL00000992', 'UR0001', 3, GETDATE(), ''), ('FL00000992', 'UR0992', 5, GETDATE(), '')");
+            // events of ADMIN and of the fixture's CLERK on the cabinet Contracts
+            Sql("INSERT INTO AUDITEVENT (FILEID, USERID, EVENT, EVENTTIME, REMARKS) VALUES ('FD00000001', 'UR0001', 3, GETDATE(), 'issue 94'), ('FD00000001', 'UR0002', 5, GETDATE(), 'issue 94')");
             Login();
             const string page = "AuditTrail.aspx?FID=&Mode=1";
             string form = Get(page);
@@ -56,12 +55,12 @@ namespace EvlaVia.Tests
             string[] users = Values(form, "chkUser$lstUser"), events = Values(form, "chklstEvent$lstEvennt");
             Assert.Equal("0", users[0]);
             string shown = Show(form, users, events);
-            Assert.Matches("audit992.txt</td><td[^>]*>ADMIN</td>.*Imported", shown);
-            Assert.Matches("audit992.txt</td><td[^>]*>CLERK992</td>.*Routed", shown);
+            Assert.Matches("Contracts</td><td[^>]*>ADMIN</td><td[^>]*>[^<]*</td><td[^>]*>Imported<", shown);
+            Assert.Matches("Contracts</td><td[^>]*>CLERK</td><td[^>]*>[^<]*</td><td[^>]*>Routed<", shown);
             Assert.Equal(users, Values(shown, "chkUser$lstUser", " selected=\"selected\""));   // still ticked
-            shown = Show(form, new[] { "UR0992" }, events);
-            Assert.Contains(">CLERK992<", shown);
-            Assert.DoesNotMatch("audit992.txt</td><td[^>]*>ADMIN<", shown);
+            shown = Show(form, new[] { "UR0002" }, events);
+            Assert.Matches("Contracts</td><td[^>]*>CLERK</td>", shown);
+            Assert.DoesNotMatch("<td[^>]*>ADMIN</td>", shown);
         }
 
         static string[] Values(string html, string list, string selected = "")
