@@ -138,13 +138,16 @@ namespace DevExpress.XtraGrid.Views.Base
             if (c.Cancel || col == null || !(EditorFor(h, col, true) is RepositoryItemPictureEdit item)) return;
             Dgv.BeginInvoke(new Action(() => { using (var ed = item.CreateEditor()) { ed.EditValue = GetRowCellValue(h, col); item.RaiseClick(ed); } }));
         }
-        internal void CloseInplace(bool post)
+        internal void CloseInplace(bool post, bool left = false)
         {
             var ed = editor; if (ed == null || closing) return;
             // the editor validates its text (a lookup's ProcessNewValue) while it is still the active editor
             closing = true; try { if (post) ed.DoValidate(); } finally { closing = false; }
             editor = null;
             if (post && !Equals(ed.EditValue, GetRowCellValue(editRow, editCol))) SetRowCellValue(editRow, editCol, ed.EditValue);
+            // the focus is leaving the grid (left): its value is posted now, the editor goes once the control clicked holds the focus
+            // (removed while the focus moves off it, it took the focus along: the control clicked had none and the typing was lost)
+            if (left && ed.IsHandleCreated) { ed.BeginInvoke(new Action(() => { if (ed.IsDisposed) return; ed.Parent?.Controls.Remove(ed); ed.Dispose(); })); return; }
             ed.Parent?.Controls.Remove(ed); ed.Dispose();
         }
         // Enter ends the edit of the cell's in-place editor in any row; the focus the table takes back from it is no focus of
@@ -373,7 +376,7 @@ namespace DevExpress.XtraGrid.Views.Base
             d.Scroll += (s, e) => { if (editor != null) CloseInplace(true); };
             d.MouseDown += (s, e) => { if (editor != null) CloseInplace(true); };
             // the editor closes and posts its value when the focus leaves the grid (another control, a button clicked)
-            GridControl.Leave += (s, e) => { if (GridControl?.MainViewCore == this && editor != null) CloseInplace(true); };
+            GridControl.Leave += (s, e) => { if (GridControl?.MainViewCore == this && editor != null) CloseInplace(true, true); };
             d.CellValueChanged += (s, e) =>
             {
                 if (GridControl?.MainViewCore != this || GridControl.Binding || e.RowIndex < 0 || e.ColumnIndex < 0) return;
