@@ -258,10 +258,10 @@ Partial Public Class frmgdpict_scanner
         End Try
     End Sub
 
-    Private Sub mruSrchFldr_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles mruSrchFldr.GotFocus
+    Private Sub mruSrchFldr_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles mruSrchFldr.GotFocus, mruSrchFldr.Click
         Try
-            ' "Folder Search" in grey is a placeholder. It is removed on focus so it is never
-            ' searched for.
+            ' "Folder Search" in grey is a placeholder. It is removed on focus, or on a click (after
+            ' Clear the box keeps the focus), so it is never searched for.
             If mruSrchFldr.ForeColor = Color.LightGray Or mruSrchFldr.Text = "Folder Search" Then
                 mruSrchFldr.Text = ""
                 mruSrchFldr.Font = New System.Drawing.Font("Verdana", 8.25, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
