@@ -496,7 +496,8 @@ Namespace MelranexWorkflow
                 WFname_Log = CStr(objDB.cmdExecuteScalar("SELECT WFNAME FROM WFMASTER WHERE WFID='" & Replace(WFID, "'", "''") & "'", True) & "")
                 CurrentStepName = objStep.STEPNAME
                 InitiateDate = Now
-                InitiatedBy_Log = TriggeredBy
+                ' the starter's name, as the log's TRIGGEREDBY and the actions' ActionBy_Log hold it (the task's history shows it)
+                InitiatedBy_Log = CStr(QueryTable("SELECT ISNULL((SELECT USERNAME FROM USERMASTER WHERE USERID=@B),@B)", "B", TriggeredBy).Rows(0)(0) & "")
                 SaveObject("WFINSTANCEMASTER", "InstanceID", Me, GetType(IWFinstanceMaster), SaveMode.Insert)
                 ' the log the history pages and reports read (WFINSTANCEMASTER_LOG)
                 Execute("INSERT INTO WFINSTANCEMASTER_LOG (INSTANCEID,WFID,WFNAME,DOCIDS,DOCNAMES,MANAGERS,WATCHERS,TRIGGERTYPE,TRIGGEREDBY,INITIATEDATE,COMMENTS) SELECT @I,@W,@N,@D,@DN,DBO.GETNAMELIST(@M),DBO.GETNAMELIST(@WA),@T,ISNULL((SELECT USERNAME FROM USERMASTER WHERE USERID=@B),@B),@DT,@C",
@@ -673,6 +674,16 @@ Namespace MelranexWorkflow
                     Execute("UPDATE WFINSTANCEMASTER SET COMPLETED=1,COMPLETEDDATE=GETDATE(),COMPLETIONTYPE=@TYPE,COMPLETEDBY=@BY WHERE INSTANCEID=@I",
                             "TYPE", CompletionType, "BY", ActionBy, "I", InstanceID)
                     Execute("UPDATE WFINSTANCEMASTER_LOG SET COMPLETED=1,COMPLETEDDATE=GETDATE(),COMPLETEDBY=@BY WHERE INSTANCEID=@I", "BY", ActionBy, "I", InstanceID)
+                    ' the next workflow (STARTNEXTWF, a WFID) starts on the instance's documents at its first step, as a trigger starts one,
+                    ' triggered (BackToBack) by this workflow's name and started by the user who completed it
+                    If (objTrans.STARTNEXTWF & "").Trim <> "" Then
+                        Dim dtNext As DataTable = QueryTable("SELECT TOP 1 S.STEPID,I.DOCIDS,I.DOCNAMES_LOG,I.WFNAME_LOG FROM WFSTEPS S INNER JOIN WFINSTANCEMASTER I ON I.INSTANCEID=@I WHERE S.WFID=@W ORDER BY S.ORDERNO",
+                                                             "I", InstanceID, "W", objTrans.STARTNEXTWF.Trim)
+                        If dtNext.Rows.Count > 0 Then
+                            objDB.storeProcedureNonQuery("WF_STARTINSTANCE", New ArrayList From {"WFID", "STEPID", "DOCIDS", "DOCNAMES", "TRIGGERTYPE", "TRIGGEREDBY", "BY"},
+                                New ArrayList From {objTrans.STARTNEXTWF.Trim, dtNext.Rows(0)("STEPID"), dtNext.Rows(0)("DOCIDS"), dtNext.Rows(0)("DOCNAMES_LOG"), CInt(WFTriggerType.BackToBack), dtNext.Rows(0)("WFNAME_LOG"), UserFullname})
+                        End If
+                    End If
                 Else
                     Dim objNext As New WFSteps(objTrans.MOVESTOSTEP)
                     Dim objDetails As New WFinstanceDetails With {
