@@ -80,6 +80,7 @@ namespace EvlaVia.Tests
             Sql("EXEC ADDSIGNATURELOG @USERID = 'UR0001', @FILEID = 'FL00000001', @CERTIFY = -1, @REASON = 'long ago', @CRID = 'CR0001'");
             Sql("UPDATE SIGNATURE_LOG SET SIGN_TIME = '2001-01-02 10:00' WHERE REASON = 'long ago'");
             Sql("EXEC ADDSIGNATURELOG @USERID = 'UR0001', @FILEID = 'FL00000001', @CERTIFY = -1, @REASON = 'today', @CRID = 'CR0001'");
+            Sql("UPDATE SIGNATURE_LOG SET SIGN_TIME = GETDATE() WHERE REASON <> 'long ago'");   // other tests' rows too, also when they were signed before midnight
             string today = System.DateTime.Today.ToString("yyyy-MM-dd"), tomorrow = System.DateTime.Today.AddDays(1).ToString("yyyy-MM-dd");
             int all = Rows(Post("SignatureLog.aspx", Get("SignatureLog.aspx"), new Dictionary<string, string> { { "__EVENTARGUMENT", "FillData" } }));
             int onlyToday = Rows(Post("SignatureLog.aspx", Get("SignatureLog.aspx"), new Dictionary<string, string> { { "__EVENTARGUMENT", "FillData" }, { "chkDate", "chkDate" }, { "dtFromDate", today }, { "dtToDate", today } }));
