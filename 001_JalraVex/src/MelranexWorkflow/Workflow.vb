@@ -500,8 +500,8 @@ Namespace MelranexWorkflow
                 InitiatedBy_Log = CStr(QueryTable("SELECT ISNULL((SELECT USERNAME FROM USERMASTER WHERE USERID=@B),@B)", "B", TriggeredBy).Rows(0)(0) & "")
                 SaveObject("WFINSTANCEMASTER", "InstanceID", Me, GetType(IWFinstanceMaster), SaveMode.Insert)
                 ' the log the history pages and reports read (WFINSTANCEMASTER_LOG)
-                Execute("INSERT INTO WFINSTANCEMASTER_LOG (INSTANCEID,WFID,WFNAME,DOCIDS,DOCNAMES,MANAGERS,WATCHERS,TRIGGERTYPE,TRIGGEREDBY,INITIATEDATE,COMMENTS) SELECT @I,@W,@N,@D,@DN,DBO.GETNAMELIST(@M),DBO.GETNAMELIST(@WA),@T,ISNULL((SELECT USERNAME FROM USERMASTER WHERE USERID=@B),@B),@DT,@C",
-                        "I", InstanceID, "W", WFID, "N", WFname_Log, "D", DocIDs, "DN", DocNames_Log, "M", Managers, "WA", Watchers, "T", TriggerType, "B", TriggeredBy, "DT", InitiateDate, "C", Comments)
+                Execute("INSERT INTO WFINSTANCEMASTER_LOG (INSTANCEID,WFID,WFNAME,DOCIDS,DOCNAMES,MANAGERS,WATCHERS,TRIGGERTYPE,TRIGGEREDBY,INITIATEDATE,COMMENTS) SELECT @I,@W,@N,@D,@DN,DBO.GETNAMELIST(@M),DBO.GETNAMELIST(@WA),@T,@B,@DT,@C",
+                        "I", InstanceID, "W", WFID, "N", WFname_Log, "D", DocIDs, "DN", DocNames_Log, "M", Managers, "WA", Watchers, "T", TriggerType, "B", InitiatedBy_Log, "DT", InitiateDate, "C", Comments)
                 Dim objDetails As New WFinstanceDetails With {
                     .ProcessID = ProcessID, .InstanceID = InstanceID, .StepID = CurrentStep, .StepName_Log = objStep.STEPNAME,
                     .StepInstructions_Log = objStep.STEPINSTRUCTIONS, .AssignedDate = Now, .DueDate = Now.AddDays(objStep.DUEBY).Add(TimeSpan.Parse(If(objStep.DUETIME = "", "00:00", objStep.DUETIME))),
