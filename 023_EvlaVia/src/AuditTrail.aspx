@@ -38,7 +38,7 @@ document.addEventListener('change', function (x) {
     </dx:PanelContent>
   </dx:ASPxRoundPanel>
   <dx:ASPxMenu ID="mnuExporter" runat="server" AutoPostBack="true" OnItemClick="mnuExporter_ItemClick"><Items><dx:MenuItem Name="TIPDF" Text="PDF" /><dx:MenuItem Name="TIXLS" Text="XLS" /><dx:MenuItem Name="TIXLSX" Text="XLSX" /><dx:MenuItem Name="TIRTF" Text="RTF" /><dx:MenuItem Name="TICSV" Text="CSV" /></Items></dx:ASPxMenu>
-  <dx:ASPxButton ID="btnClose" runat="server" Text="Close" AutoPostBack="false" />
+  <dx:ASPxButton ID="btnClose" runat="server" Text="Close" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ parent.HideGeneralWindow(); }" />
   <dx:ASPxPopupControl ID="WinDocBrowser" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
 </form>
 </body>

@@ -22,7 +22,7 @@
   <dx:ASPxMenu ID="mnuEditWF" runat="server" ClientSideEvents-ItemClick="function(s,e){ OpenWorkflow('E'); }"><Items><dx:MenuItem Name="EditWF" Text="Edit" /></Items></dx:ASPxMenu>
   <dx:ASPxMenu ID="mnuDeleteWF" runat="server" ClientSideEvents-ItemClick="function(s,e){ if (GrdMain.GetFocusedRowIndex() >= 0 &amp;&amp; confirm('Delete the workflow?')) callbackMain.PerformCallback('DeleteWF'); }"><Items><dx:MenuItem Name="TIDelete" Text="Delete" /></Items></dx:ASPxMenu>
   <dx:ASPxMenu ID="mnuCrCopy" runat="server" ClientSideEvents-ItemClick="function(s,e){ if (GrdMain.GetFocusedRowIndex() >= 0) callbackMain.PerformCallback('CreateCopy'); }"><Items><dx:MenuItem Name="TICrCopy" Text="Create copy" /></Items></dx:ASPxMenu>
-  <dx:ASPxMenu ID="mnuClose" runat="server"><Items><dx:MenuItem Name="Close" Text="Close" /></Items></dx:ASPxMenu>
+  <dx:ASPxMenu ID="mnuClose" runat="server" ClientSideEvents-ItemClick="function(s,e){ parent.HideGeneralWindow(); }"><Items><dx:MenuItem Name="Close" Text="Close" /></Items></dx:ASPxMenu>
   <dx:ASPxCallbackPanel ID="callbackMain" runat="server" ClientInstanceName="callbackMain" OnCallback="callbackMain_Callback">
     <asp:UpdatePanel ID="upWorkflow" runat="server" UpdateMode="Conditional" OnUnload="upWorkflow_Unload"><ContentTemplate>
       <dx:ASPxGridView ID="GrdMain" runat="server" ClientInstanceName="GrdMain" KeyFieldName="WFID" OnDataBinding="GrdMain_DataBinding" OnHtmlDataCellPrepared="GrdMain_HtmlDataCellPrepared">

@@ -20,6 +20,11 @@
   // it); a click on one downloads it. The icon's click is not its row's (no selection).
   function ImageClick(s, e) { if (window.event) window.event.stopPropagation(); if (/attachment\.png$/.test(s.GetMainElement().src)) cbPnlMenu.PerformCallback('WFATTACHMENT##' + s.cp_JSPROP); }
   function update_cabinet() { document.forms[0].style.display = 'none'; document.body.appendChild(document.createTextNode('The step is done.')); }
+  // Cancel: the step is left as it was (Page_Load named the user among its viewers: ViewedBytoProcess) and its window closes
+  function btnCancel_Click() {
+    fetch('WFProcess.aspx/ViewedBytoProcess', { method: 'POST', headers: { 'Content-Type': 'application/json; charset=utf-8' }, body: JSON.stringify({ blnView: false, InstanceID: document.getElementById('hdnWFInstanceID').value }) })
+      .then(function () { parent.HideProcessWindow(); parent.HideGeneralWindow(); });
+  }
   function SelectedTransition() {
     if (rdTransition.GetVisible()) return rdTransition.GetValue();
     if (cmbTransition.GetVisible()) return cmbTransition.GetValue();
@@ -73,7 +78,7 @@
   <asp:HiddenField ID="hdnDigitallySign" runat="server" />
   <asp:HiddenField ID="hdnblnFoundPDF" runat="server" />
   <dx:ASPxCheckBox ID="chkTakeOwnership" runat="server" Text="Take ownership" />
-  <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" />
+  <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="btnCancel_Click" />
   <dx:ASPxButton ID="btnOk" runat="server" Text="OK" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ __doPostBack('', 'COMMIT##' + (SelectedTransition() || '') + '##'); }" />
   <dx:ASPxHiddenField ID="hdnWFProcess" runat="server" />
   <dx:ASPxPopupControl ID="WinDocBrowser" runat="server" ClientInstanceName="_WinDocBrowser" HeaderText="Users" />
