@@ -63,7 +63,7 @@ function AddRights() {
     <asp:HiddenField ID="hdnUDID" runat="server" />
   </ContentTemplate></asp:UpdatePanel>
   <dx:ASPxButton ID="btnAdd" runat="server" Text="Add" AutoPostBack="false" ClientSideEvents-Click="function(){AddRights();}" />
-  <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(){window.close();}" />
+  <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(){ if (parent != window && parent.HideGeneralWindow) parent.HideGeneralWindow(); else window.close(); }" />
 </form>
 </body>
 </html>

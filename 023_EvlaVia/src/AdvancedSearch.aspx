@@ -89,7 +89,7 @@
   <dx:ASPxButton ID="btnSaveSearch" runat="server" Text="Save search" Visible="false" OnClick="btnSaveSearch_Click" />
   <asp:HiddenField ID="HdnFld" runat="server" />
   <dx:ASPxButton ID="btnSearch" runat="server" Text="Search" OnClick="btnSearch_Click" />
-  <dx:ASPxButton ID="btnClose" runat="server" Text="Close" AutoPostBack="false" />
+  <dx:ASPxButton ID="btnClose" runat="server" Text="Close" AutoPostBack="false" ClientSideEvents-Click="function(){if (parent.HideGeneralWindow) parent.HideGeneralWindow();}" />
   <dx:ASPxPopupControl ID="WinDocBrowser" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
 </form>
 </body>

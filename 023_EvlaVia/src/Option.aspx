@@ -9,7 +9,7 @@
 <script type="text/javascript">
 function HideProcessWindow() { }
 function ShowProcessWindow() { }
-function OnCloseClick() { if (window.opener) window.close(); }
+function OnCloseClick() { if (window.opener) window.close(); else if (parent.HideGeneralWindow) parent.HideGeneralWindow(); }
 // Change password opens Change_Password in GeneralWindowChangePWd, which its success closes (ClosePassword)
 function ClosePassword(r) { GeneralWindowChangePWd.Hide(); }
 function DeleteShare() {
@@ -70,7 +70,7 @@ function DeleteShare() {
   </dx:PanelContent></dx:ASPxPanel>
   </ContentTemplate></asp:UpdatePanel>
   <dx:ASPxButton ID="btnOk" runat="server" Text="OK" OnClick="btnOk_Click" />
-  <dx:ASPxButton ID="btnClose" runat="server" Text="Close" AutoPostBack="false" ClientSideEvents-Click="function(){window.close();}" />
+  <dx:ASPxButton ID="btnClose" runat="server" Text="Close" AutoPostBack="false" ClientSideEvents-Click="function(){OnCloseClick();}" />
   <asp:HiddenField ID="hdnIdleTime" runat="server" />
   <asp:HiddenField ID="hdnopentaskinnewpage" runat="server" />
   <asp:HiddenField ID="hdnshowdocviewer" runat="server" />

@@ -19,7 +19,7 @@
     <dx:ASPxPanel ID="pnlNote" runat="server"><dx:ASPxLabel ID="lblNote" runat="server" Text="Note:" /> <dx:ASPxLabel ID="lblText" runat="server" Text="The owner is given to what is made in the folder from now on." /></dx:ASPxPanel>
     <dx:ASPxPanel ID="ASPxPanel1" runat="server"><dx:ASPxLabel ID="lblNote1" runat="server" Text="Note:" /> <dx:ASPxLabel ID="lblText1" runat="server" Text="Clear the check box to remove the setting." /></dx:ASPxPanel>
     <dx:ASPxButton ID="btnOk" runat="server" Text="OK" AutoPostBack="false" ClientSideEvents-Click="function(s, e) { __doPostBack('', 'SAVEOWNERSHIP'); }" />
-    <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" />
+    <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(){if (parent.HideGeneralWindow) parent.HideGeneralWindow();}" />
   </dx:ASPxRoundPanel>
 </form>
 </body>

@@ -47,7 +47,7 @@
   <dx:ASPxButton ID="cmdRemoveAll" runat="server" Text="Remove all" AutoPostBack="false" ClientSideEvents-Click="function(){Post('RemoveAllRetention');}" />
   <dx:ASPxButton ID="cmdRemove" runat="server" Text="Remove" AutoPostBack="false" ClientSideEvents-Click="function(){Post('RemoveRetention');}" />
   <dx:ASPxButton ID="cmdSave" runat="server" Text="Save" AutoPostBack="false" ClientSideEvents-Click="function(){var v=document.querySelector('[name=txtVolume]'); if (v) if (!/^\s*(\d+(\.\d*)?)?\s*$/.test(v.value)) { alert('The volume is a number.'); return; } Post('ValidateCustomFields');}" />
-  <dx:ASPxButton ID="cmdClose" runat="server" Text="Close" AutoPostBack="false" ClientSideEvents-Click="function(){window.close();}" />
+  <dx:ASPxButton ID="cmdClose" runat="server" Text="Close" AutoPostBack="false" ClientSideEvents-Click="function(){if (parent.HideGeneralWindow) parent.HideGeneralWindow();}" />
   <dx:ASPxPopupControl ID="WinDocBrowser" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
 </form>
 </body>

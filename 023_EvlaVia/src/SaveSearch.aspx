@@ -16,7 +16,7 @@
   </Items></dx:ASPxRadioButtonList>
   <dx:ASPxCheckBox ID="chkShowCriteria" runat="server" Text="Show the criteria when the search is opened" />
   <dx:ASPxButton ID="btnOk" runat="server" Text="OK" OnClick="btnOk_Click" />
-  <dx:ASPxButton ID="btncancel" runat="server" Text="Cancel" AutoPostBack="false" />
+  <dx:ASPxButton ID="btncancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(){if (parent.HideGeneralWindow) parent.HideGeneralWindow();}" />
 </form>
 </body>
 </html>

@@ -7,7 +7,7 @@
 <head runat="server"><title>Version note</title><link rel="stylesheet" href="css/site.css" />
 <script type="text/javascript">
   function HideProcessWindow() { }
-  function CloseMain() { if (window.parent && window.parent !== window && window.parent.RefreshVersions) window.parent.RefreshVersions(); else if (window.opener) window.close(); }
+  function CloseMain() { if (window.parent && window.parent !== window && window.parent.RefreshVersions) window.parent.RefreshVersions(); else if (window.opener) window.close(); else if (window.parent.HideGeneralWindow) window.parent.HideGeneralWindow(); }
   // Cancel on a version's note (the versions window's WinVersionNotes)
   function Win_Close() { if (parent.WinVersionNotes) parent.WinVersionNotes.Hide(); }
 </script></head>

@@ -6,7 +6,7 @@
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>Comments</title><link rel="stylesheet" href="css/site.css" />
 <script type="text/javascript">
-  function btnClose_Click(s, e) { if (window.parent && window.parent !== window && window.parent.HideProcessWindow) window.parent.HideProcessWindow(); else window.close(); }
+  function btnClose_Click(s, e) { if (window.parent && window.parent !== window && window.parent.HideProcessWindow) { window.parent.HideProcessWindow(); if (window.parent._GeneralWindowNoRefresh) window.parent._GeneralWindowNoRefresh.Hide(); } else window.close(); }
 </script></head>
 <body>
 <form id="form1" runat="server">

@@ -9,7 +9,7 @@
   function btnDelegate_Click(s, e) { __doPostBack('', 'COMMIT'); }
   function HideProcessWindow() { if (window.parent && window.parent !== window && window.parent.HideProcessWindow) window.parent.HideProcessWindow(); else window.addEventListener('DOMContentLoaded', function () { document.getElementById('lblDone').style.display = 'inline'; }); }
   function RefreshWFList() { if (window.parent && window.parent !== window && window.parent.RefreshWFList) window.parent.RefreshWFList(); }
-  function btnClose_Click(s, e) { if (window.parent && window.parent !== window && window.parent.HideProcessWindow) window.parent.HideProcessWindow(); else window.close(); }
+  function btnClose_Click(s, e) { if (window.parent && window.parent !== window && window.parent.HideProcessWindow) { window.parent.HideProcessWindow(); if (window.parent._GeneralWindowNoRefresh) window.parent._GeneralWindowNoRefresh.Hide(); } else window.close(); }
 </script></head>
 <body>
 <form id="form1" runat="server">

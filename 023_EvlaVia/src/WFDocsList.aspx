@@ -9,7 +9,7 @@
 <head runat="server"><title>Workflow documents</title><link rel="stylesheet" href="css/site.css" />
 <script type="text/javascript">
   function cmbWF_SelectedIndexChanged(s, e) { __doPostBack('', 'UpdateGrid##' + s.value); }
-  function btnOK_Click(s, e) { if (window.parent && window.parent !== window && window.parent.HideProcessWindow) window.parent.HideProcessWindow(); else window.close(); }
+  function btnOK_Click(s, e) { if (window.parent && window.parent !== window && window.parent.HideProcessWindow) { window.parent.HideProcessWindow(); if (window.parent._GeneralWindowNoRefresh) window.parent._GeneralWindowNoRefresh.Hide(); } else window.close(); }
 </script></head>
 <body>
 <form id="form1" runat="server">
