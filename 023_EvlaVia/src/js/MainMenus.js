@@ -108,7 +108,7 @@ function OnMainMenuItemClick(s, e) {
       else if (n == 'TIRESENDSL') mnuPage('ResendLinkSignReq', { tokenid: tk }).then(function (r) { alert(r); mnuLinks(); });
       else if (n == 'TIEXPIRYSL' || n == 'TIDELETESL') { if (confirm((n == 'TIDELETESL' ? 'Delete' : 'Expire') + ' this link?')) mnuPage('Delete_ExpireSharedLink', { TokenID: tk, Mode: n == 'TIDELETESL' ? 'D' : 'E', LinkType: lt }).then(function (r) { if (r != 'T') alert('The link was not changed.'); mnuLinks(); }); }
       else if (n == 'TICANCELREQSR') { if (confirm('Cancel this signature request?')) mnuPage('CancelSignRequest', { tokenid: tk }).then(function () { mnuLinks(); }); }
-      else if (n == 'TISUMMARYSR') mnuOpen('SignReqSummary.aspx?tokenid=' + q(tk), e.item.GetText());
+      else if (n == 'TISUMMARYSR') mnuOpen('SignReqSummary.aspx?tokenid=' + q(tk), e.item.GetText(), 'GeneralWindowNoRefresh');
       else mnuOpen('rptShareHistory.aspx?LINK=' + (n == 'TISIGNCERT' ? 'SR' : lt) + '&TOKENID=' + q(tk), e.item.GetText());
       break;
     case 'Clear Status': if (mnuNeed(it.id)) __doPostBack('', 'ClearStatus##' + it.id); break;
