@@ -214,7 +214,8 @@ namespace DevExpress.XtraTreeList
             var hi = new TreeListHitInfo { MousePoint = pt, Node = Wrap(t.Node), Column = Columns.Count > 0 ? Columns.VisibleFirst() : null };
             switch (t.Location)
             {
-                case TreeViewHitTestLocations.Label: hi.HitInfoType = HitInfoType.Cell; break;
+                // a node's cells fill its row (drawn side by side): right of the text is still a cell, as on the real tree list
+                case TreeViewHitTestLocations.Label: case TreeViewHitTestLocations.RightOfLabel: hi.HitInfoType = HitInfoType.Cell; break;
                 case TreeViewHitTestLocations.Image: hi.HitInfoType = HitInfoType.SelectImage; break;
                 case TreeViewHitTestLocations.StateImage: hi.HitInfoType = HitInfoType.StateImage; break;
                 case TreeViewHitTestLocations.PlusMinus: hi.HitInfoType = HitInfoType.Button; break;
