@@ -27,8 +27,17 @@
   }
   window.addEventListener('load', JoinRows);
   if (window.Sys && Sys.WebForms) Sys.WebForms.PageRequestManager.getInstance().add_endRequest(JoinRows);
+  // Close: a window opened by window.open closes; in a page's pop-up that pop-up hides (the actions control's
+  // ClosePicker_<UNIKEY>, else the page's _WinDocBrowser)
+  function ClosePicker() {
+    var key = new URLSearchParams(location.search).get('UNIKEY');
+    if (window.opener) window.close();
+    else if (key && parent['ClosePicker_' + key]) parent['ClosePicker_' + key]();
+    else if (parent._WinDocBrowser) parent._WinDocBrowser.Hide();
+  }
   function SelectDocs() {
     var target = window.opener || window.parent;
+    if (document.getElementById('HdnFFIDs').value == '') { ClosePicker(); return; }   // nothing picked: nothing is handed on
     // a page that takes the ids itself (RelationForm's AddDocs) gets them; the others read the AddDocs post-back
     if (target && target !== window && typeof target.AddDocs == 'function') target.AddDocs(document.getElementById('HdnFFIDs').value.split('#').join(','));
     else if (target && target !== window) target.__doPostBack('', 'AddDocs::' + document.getElementById('HdnFFIDs').value.split('#').join(',') + '::' + document.getElementById('TxtFileNames').value.split(';').join(',') + '::' + document.getElementById('HdnIconPaths').value.split('#').join(','));
@@ -54,7 +63,7 @@
     <dx:ASPxButton ID="btnSelect" runat="server" Text="Select" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ SelectDocs(); }" /></dx:ASPxButton>
     <dx:ASPxLabel ID="lblType" runat="server" Text="Type" />
     <dx:ASPxComboBox ID="ddlFilter" runat="server" AutoPostBack="false" onchange="__doPostBack('', 'Filter')" />
-    <dx:ASPxButton ID="btnClose" runat="server" Text="Close" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ if (window.opener) window.close(); }" /></dx:ASPxButton>
+    <dx:ASPxButton ID="btnClose" runat="server" Text="Close" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ ClosePicker(); }" /></dx:ASPxButton>
     <asp:HiddenField ID="UpdateFIDs" runat="server" /><asp:HiddenField ID="UpdateFNames" runat="server" /><asp:HiddenField ID="UpdateFFpath" runat="server" />
     <asp:HiddenField ID="UpdateIconPath" runat="server" /><asp:HiddenField ID="HdnIconPaths" runat="server" /><asp:HiddenField ID="HdnFFIDs" runat="server" />
   </ContentTemplate></asp:UpdatePanel>

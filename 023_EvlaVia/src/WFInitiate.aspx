@@ -47,7 +47,7 @@
   <asp:UpdatePanel ID="updRdlstDocs" runat="server" UpdateMode="Conditional"><ContentTemplate>
     <dx:ASPxRadioButtonList ID="rdlstDocs" runat="server" SelectedIndex="0"><Items><dx:ListEditItem Text="One workflow for all documents" Value="0" /><dx:ListEditItem Text="One workflow per document" Value="1" /></Items></dx:ASPxRadioButtonList>
   </ContentTemplate></asp:UpdatePanel>
-  <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" />
+  <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ parent._GeneralWindowNoRefresh.Hide(); }" />
   <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional" OnUnload="UpdatePanel1_Unload"><ContentTemplate>
     <dx:ASPxButton ID="btnOk" runat="server" Text="Start" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ __doPostBack('', 'COMMIT'); }" />
   </ContentTemplate></asp:UpdatePanel>
