@@ -383,7 +383,11 @@ namespace DevExpress.XtraGrid.Views.Base
                 var item = c.Cancel ? null : EditorFor(e.RowIndex, col, true);
                 if (item == null || item is RepositoryItemCheckEdit && d.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn) return;
                 // a check editor given to one cell of a text column is ticked by a click (ClickCheck), not edited as text
-                e.Cancel = true; if (item is RepositoryItemCheckEdit) return; int r = e.RowIndex; var at = click; d.BeginInvoke(new Action(() => ShowInplace(r, col, item, at)));
+                // the editor shows once the table's edit has begun; a control outside the grid that took the focus meanwhile (the click
+                // that closed a cell's open list, whose Closed went on to the next row) keeps it, as the real grid's editor, shown at
+                // once, closes when the focus leaves the grid
+                e.Cancel = true; if (item is RepositoryItemCheckEdit) return; int r = e.RowIndex; var at = click; var was = FocusOutside();
+                d.BeginInvoke(new Action(() => { var now = FocusOutside(); if (now == null || now == was) ShowInplace(r, col, item, at); }));
             };
             d.CellClick += (s, e) => { if (GridControl?.MainViewCore == this && e.RowIndex >= 0 && e.ColumnIndex >= 0 && !d.ReadOnly && !d.Columns[e.ColumnIndex].ReadOnly && !(d.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn)) { var col = Columns.ForDgv(d.Columns[e.ColumnIndex]); if (d.Columns[e.ColumnIndex] is DataGridViewImageColumn) ClickPicture(e.RowIndex, col); else if (EditorFor(e.RowIndex, col, true) is RepositoryItemCheckEdit ce) ClickCheck(e.RowIndex, col, ce); else { click = d.PointToClient(Control.MousePosition); d.BeginEdit(true); click = null; } } };
             d.CurrentCellChanged += (s, e) => { if (editor != null) CloseInplace(true); };
@@ -456,6 +460,13 @@ namespace DevExpress.XtraGrid.Views.Base
                 else if ((v == null || v is DBNull) && d.Columns[e.ColumnIndex] is DataGridViewImageColumn) { e.Value = NoPicture; e.FormattingApplied = true; }
                 FormatCell(e.RowIndex, col, e.CellStyle, v);
             };
+        }
+        // the focused control of the grid's window when it is not in the grid
+        Control FocusOutside()
+        {
+            Control f = GridControl?.FindForm(), c = f;
+            while (c != null && !c.Focused) c = c.Controls.Cast<Control>().FirstOrDefault(k => k.ContainsFocus);
+            return c == null || GridControl.Contains(c) ? null : c;
         }
         static readonly Image NoPicture = new Bitmap(1, 1);
         void CommitCheck(DataGridView d)
