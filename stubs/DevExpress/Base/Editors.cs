@@ -497,6 +497,23 @@ namespace DevExpress.XtraEditors
     {
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemMRUEdit();
         public new RepositoryItemMRUEdit Properties => (RepositoryItemMRUEdit)base.Properties;
+        // the text it takes (validated as the focus leaves, or on Enter) goes to the top of its list, once; the list keeps at
+        // most MaxItemCount items
+        protected override void OnValidated(EventArgs e)
+        {
+            base.OnValidated(e);
+            var t = Text; if (!IsModified || t.Length == 0) return;
+            IsModified = false;
+            var items = Properties.Items;
+            for (int i = items.Count - 1; i >= 0; i--) if (Convert.ToString(items[i]) == t) items.RemoveAt(i);
+            items.Insert(0, t);
+            while (Properties.MaxItemCount > 0 && items.Count > Properties.MaxItemCount) items.RemoveAt(items.Count - 1);
+        }
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            base.OnKeyDown(e);
+            if (!e.Handled && e.KeyCode == Keys.Enter && Properties.ValidateOnEnterKey) DoValidate();
+        }
     }
 
     public class ImageComboBoxEdit : ComboBoxEdit

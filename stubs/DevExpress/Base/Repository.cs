@@ -183,6 +183,7 @@ namespace DevExpress.XtraEditors.Repository
 
     public class RepositoryItemMRUEdit : RepositoryItemComboBox
     {
+        public RepositoryItemMRUEdit() { ValidateOnEnterKey = true; }
         public bool AllowRemoveMRUItems { get; set; } = true;
         public int MaxItemCount { get; set; } = 10;
         protected override BaseEdit CreateEditorCore() => new MRUEdit();
