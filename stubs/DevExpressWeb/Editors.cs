@@ -330,12 +330,13 @@ namespace DevExpress.Web
             foreach (var i in ShownItems)
             {
                 writer.AddAttribute(HtmlTextWriterAttribute.Value, Convert.ToString(i.Value));
-                if (Convert.ToString(i.Value) == Convert.ToString(Value)) writer.AddAttribute(HtmlTextWriterAttribute.Selected, "selected");
+                if (ShowsSelected(i)) writer.AddAttribute(HtmlTextWriterAttribute.Selected, "selected");
                 writer.RenderBeginTag(HtmlTextWriterTag.Option);
                 writer.WriteEncodedText(i.Text ?? "");
                 writer.RenderEndTag();
             }
         }
+        protected virtual bool ShowsSelected(ListEditItem i) { return Convert.ToString(i.Value) == Convert.ToString(Value); }
         // The items the page adds one by one (Items.Add, not a bound data source) are kept in the view state, as the
         // editor keeps them across post-backs; a list given in the markup is made again from it.
         protected override object SaveViewState()
@@ -434,18 +435,7 @@ namespace DevExpress.Web
             base.AddAttributesToRender(writer);
         }
         // the items ticked stay ticked after a post-back
-        protected override void RenderContents(HtmlTextWriter writer)
-        {
-            if (SelectionMode == ListEditSelectionMode.Single || Items.Count == 0) { base.RenderContents(writer); return; }
-            foreach (var i in Items)
-            {
-                writer.AddAttribute(HtmlTextWriterAttribute.Value, Convert.ToString(i.Value));
-                if (i.Selected || Convert.ToString(i.Value) == Convert.ToString(Value)) writer.AddAttribute(HtmlTextWriterAttribute.Selected, "selected");
-                writer.RenderBeginTag(HtmlTextWriterTag.Option);
-                writer.WriteEncodedText(i.Text ?? "");
-                writer.RenderEndTag();
-            }
-        }
+        protected override bool ShowsSelected(ListEditItem i) { return SelectionMode != ListEditSelectionMode.Single && Items.Count > 0 && i.Selected || base.ShowsSelected(i); }
     }
 
     /// <summary>Radio and check lists: one input per item.</summary>

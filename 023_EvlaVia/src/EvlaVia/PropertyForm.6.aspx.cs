@@ -449,17 +449,8 @@ namespace EvlaVia
                         {
                             DataRow r = sections.Rows[i];
                             if (r["TRANSTYPE"].ToString() == "N" || r["TRANSTYPE"].ToString() == "Y")
-                                using (var cmd = new SqlCommand("ADDSECTION", con, tran) { CommandType = CommandType.StoredProcedure })
-                                {
-                                    cmd.Parameters.AddWithValue("@SECTIONNAME", r["SECTIONNAME"].ToString());
-                                    cmd.Parameters.AddWithValue("@SECTIONDESC", r["SECDESCRIPTION"]);
-                                    cmd.Parameters.AddWithValue("@SECTIONCOLOR", r["COLORNO"]);
-                                    cmd.Parameters.AddWithValue("@SECORDID", i + 1);
-                                    cmd.Parameters.AddWithValue("@SECTYPE", r["SECTYPE"]);
-                                    cmd.Parameters.AddWithValue("@FID", FFID);
-                                    cmd.Parameters.AddWithValue("@DEFAULTSECTION", r["DEFAULTSECTION"]);
-                                    cmd.ExecuteNonQuery();
-                                }
+                                Exec(con, tran, "EXEC ADDSECTION @SECTIONNAME = @p0, @SECTIONDESC = @p1, @SECTIONCOLOR = @p2, @SECORDID = @p3, @SECTYPE = @p4, @FID = @p5, @DEFAULTSECTION = @p6",
+                                    r["SECTIONNAME"].ToString(), r["SECDESCRIPTION"], r["COLORNO"], i + 1, r["SECTYPE"], FFID, r["DEFAULTSECTION"]);
                             else
                                 Exec(con, tran, "UPDATE SECTION SET SECTIONNAME = @p0, SECDESCRIPTION = @p1, SECCOLOR = @p2, ORDERID = @p3, DEFAULTSECTION = @p4 WHERE SECTIONID = @p5",
                                     r["SECTIONNAME"].ToString(), r["SECDESCRIPTION"], r["COLORNO"], i + 1, r["DEFAULTSECTION"], r["SECTIONID"].ToString());
