@@ -33,9 +33,15 @@ Partial Public Class frmAddFileFolder
         End Try
     End Sub
 
-    ''' <summary>Escape closes the dialog as its Cancel button does.</summary>
+    ''' <summary>Escape closes the dialog as its Cancel button does, unless it cancelled the edit of an index cell.</summary>
     Private Sub frmAddFileFolder_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyUp
-        If e.KeyCode = Keys.Escape AndAlso cmdCancel.Enabled Then cmdCancel.PerformClick()
+        If e.KeyCode = Keys.Escape AndAlso cmdCancel.Enabled AndAlso Not blnCellEscape Then cmdCancel.PerformClick()
+    End Sub
+
+    ''' <summary>Notes an Escape pressed while an index cell is edited: the key preview gets it before the cell's editor, which cancels that edit.</summary>
+    Private blnCellEscape As Boolean
+    Private Sub frmAddFileFolder_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+        blnCellEscape = e.KeyCode = Keys.Escape AndAlso PropProf.gvProfile.IsEditing
     End Sub
 
     ''' <summary>Shows the preview panel with the focused file: PDFs in the PDF viewer, the other kinds in the previewer.</summary>

@@ -140,4 +140,8 @@ Partial Public NotInheritable Class SqlServerFixture
         ' What setup writes (fmrser: Skin); the dialogs read it when they are made.
         SetRegistry(Microsoft.Win32.Registry.LocalMachine, "Software\Melranex\DVSB\Server", "Skin", "Default Style")
     End Sub
+
+    Private Sub Stopping()
+        Smtp.Stop()
+    End Sub
 End Class

@@ -12,8 +12,21 @@ Public NotInheritable Class SmtpReceiver
     Public Sub New()
         listener.Start()
         Port = CType(listener.LocalEndpoint, IPEndPoint).Port
-        Dim t As New Threading.Thread(AddressOf Serve) With {.IsBackground = True}
+        Dim t As New Threading.Thread(AddressOf Run) With {.IsBackground = True}
         t.Start()
+    End Sub
+
+    ''' <summary>Ends its thread (a thread still waiting for a client when the tests end is left in the test domain).</summary>
+    Public Sub [Stop]()
+        listener.Stop()
+    End Sub
+
+    ' Serves until Stop: the wait for the next client then fails.
+    Private Sub Run()
+        Try
+            Serve()
+        Catch ex As Exception When TypeOf ex Is SocketException OrElse TypeOf ex Is InvalidOperationException
+        End Try
     End Sub
 
     Private Sub Serve()

@@ -47,6 +47,11 @@ namespace DevExpress.XtraEditors
             }
             base.OnLoad(e);
         }
+        // Windows validates no control of a dialog shown by ShowDialog when it closes; Mono's close validated every
+        // control of it (the import dialog's Cancel ran the Title box's Validating)
+        bool closing;
+        protected override void WndProc(ref Message m) { closing = m.Msg == 0x10 && Modal; base.WndProc(ref m); closing = false; }
+        public override bool ValidateChildren() { if (!closing) return base.ValidateChildren(); closing = false; return true; }
     }
     public class FormIconOptions
     {

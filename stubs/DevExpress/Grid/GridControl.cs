@@ -112,10 +112,11 @@ namespace DevExpress.XtraGrid
         public GridDataGridView() { DoubleBuffered = true; }
         protected override void OnDataError(bool displayErrorDialogIfNoHandler, DataGridViewDataErrorEventArgs e) { e.ThrowException = false; }
         // Enter in a cell's in-place editor goes on to the editor (its KeyDown ends the edit and the row stays focused, as on
-        // the real grid); the table moves no row down
+        // the real grid); the table moves no row down. Escape goes on to it too (its KeyDown cancels that cell's edit): the
+        // form's CancelButton does not take it
         protected override bool ProcessDialogKey(Keys keyData)
         {
-            if (keyData == Keys.Enter && (Parent as GridControl)?.MainViewCore is ColumnView v && v.ActiveEditor != null) return false;
+            if ((keyData == Keys.Enter || keyData == Keys.Escape) && (Parent as GridControl)?.MainViewCore is ColumnView v && v.ActiveEditor != null) return false;
             return base.ProcessDialogKey(keyData);
         }
         // the keys held with a press (MK_SHIFT, MK_CONTROL), which come with its message

@@ -121,8 +121,8 @@ namespace DevExpress.XtraGrid.Views.Base
             ed.EditValue = GetRowCellValue(h, col);
             ed.KeyDown += (s, e) =>
             {
-                if (e.KeyCode == Keys.Escape) { CloseInplace(false); d.Focus(); e.Handled = true; }
-                else if (e.KeyCode == Keys.Enter || e.KeyCode == Keys.Tab) { CloseOnEnter(); e.Handled = true; }
+                if (e.KeyCode == Keys.Escape) { CloseOnKey(false); e.Handled = true; }
+                else if (e.KeyCode == Keys.Enter || e.KeyCode == Keys.Tab) { CloseOnKey(true); e.Handled = true; }
             };
             d.Controls.Add(ed); ed.Focus();
             ShownEditor?.Invoke(this, EventArgs.Empty);
@@ -157,6 +157,8 @@ namespace DevExpress.XtraGrid.Views.Base
             var ed = editor; if (ed == null || closing) return;
             // the editor validates its text (a lookup's ProcessNewValue) while it is still the active editor
             closing = true; try { if (post) ed.DoValidate(); } finally { closing = false; }
+            // a cancelled edit (Escape) shows the cell's value again before the editor goes: leaving it takes no typed text
+            if (!post) { ed.Properties.LockEvents(); try { ed.EditValue = GetRowCellValue(editRow, editCol); } finally { ed.Properties.UnLockEvents(); } }
             editor = null;
             if (post && !Equals(ed.EditValue, GetRowCellValue(editRow, editCol))) SetRowCellValue(editRow, editCol, ed.EditValue);
             // the focus is leaving the grid (left): its value is posted now, the editor goes once the control clicked holds the focus
@@ -164,9 +166,9 @@ namespace DevExpress.XtraGrid.Views.Base
             if (left && ed.IsHandleCreated) { ed.BeginInvoke(new Action(() => { if (ed.IsDisposed) return; ed.Parent?.Controls.Remove(ed); ed.Dispose(); })); return; }
             ed.Parent?.Controls.Remove(ed); ed.Dispose();
         }
-        // Enter ends the edit of the cell's in-place editor in any row; the focus the table takes back from it is no focus of
-        // the view's from another control
-        internal void CloseOnEnter() { if (editor == null) return; ownFocus = true; try { CloseInplace(true); Dgv.Focus(); } finally { ownFocus = false; } }
+        // Enter ends the edit of the cell's in-place editor in any row (Escape cancels it); the focus the table takes back from it
+        // is no focus of the view's from another control
+        internal void CloseOnKey(bool post) { if (editor == null) return; ownFocus = true; try { CloseInplace(post); Dgv.Focus(); } finally { ownFocus = false; } }
         internal DataGridView Dgv => GridControl?.Dgv;
         bool IsMain => GridControl != null && GridControl.MainViewCore == this;
         public GridColumn FocusedColumn
