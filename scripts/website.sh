@@ -48,6 +48,8 @@ mkdir -p "$site/SignRequest" && cp "$src"/SignRequest/*.aspx "$src"/SignRequest/
 ln -s ../Upload "$site/SignRequest/Upload"   # the signing (Main.sign_document) writes to "Upload" beside the page that calls it
 mkdir -p "$site/web_Digi_Sign" && cp "$src"/web_Digi_Sign/*.aspx "$site/web_Digi_Sign/"
 cp -r "$src/App_Themes" "$src/images" "$src/css" "$src/js" "$site/"
+# the workflow designer's drawing (Workflow_Designer.aspx frames it): the desktop designer's page, 018's htmworkflow.html
+cp "$root/018_dvWorkflow/src/htmworkflow.html" "$site/" && cp "$root/018_dvWorkflow/src/js/info.png" "$site/js/"
 ln -s images "$site/Images"   # the pages name the folder in both cases (Images\Search\..., images/...)
 # the installer's part: it records that it made the site (InstallbyUs, read by 017's service grid)
 if [ -n "$kept" ]; then mv "$kept" "$site/Web.config"; else sed -i 's|<appSettings>|<appSettings>\n    <add key="InstallbyUs" value="True" />|' "$site/Web.config"; fi

@@ -90,8 +90,9 @@ GO
 INSERT INTO AUDITTEMPLATE (AUDITTEMPID, AUDITFLG) VALUES ('AT00000000', '00000010000110111101001000000')
 GO
 -- 023: the everyone group: NewUser puts each new user in it ("blnaddevryonegroup"), a new workflow's initiators
--- start with it (WFNewWorkflow), Users_Groups and NewGroup keep it from being deleted or listed.
-INSERT INTO GROUPMASTER (GROUPID, GROUPNAME) VALUES ('GR0000', 'Everyone')
+-- start with it (WFNewWorkflow), Users_Groups and NewGroup keep it from being deleted or listed. Its own rights are
+-- none (a new group's, 039), which AddSecurity ticks when it is picked.
+INSERT INTO GROUPMASTER (GROUPID, GROUPNAME, GROUPRIGHT) VALUES ('GR0000', 'Everyone', 'NNNNNNNNNNNN')
 
 GO
 -- the administrator is in it, as each user who is not read-only (015's update to 10.0 puts the existing ones in it):

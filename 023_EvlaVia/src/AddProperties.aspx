@@ -3,9 +3,11 @@
 <%@ Register Src="~/Controls/UCAttachment.ascx" TagName="UCAttachment" TagPrefix="uc" %>
 <%-- AddProperties (ID=-1: a new index; else the index's PROPERTYID): the controls its code-behind declares, in their
      plainest working markup. Its kinds: user input (a data type, a mask, unique values), a list of static values, or a
-     dynamic value. Save posts "SAVEPROP"; the list's buttons post BTNADDSTATIC_CLICK, BTNSTATICEDIT_CLICK,
-     BTNSTATICDEL_CLICK, the user-input list BTNDELETEINDEX_CLICK, BTNDELETEALLINDEX_CLICK. Once saved, the page that
-     opened it is told (IndexSaved(name): the profile page adds it to its list; else a "REFRESH" post-back). --%>
+     dynamic value; choosing User input or Static values posts PROPVALTOUI or PROPVALTOST, which enables its part. Save
+     posts "SAVEPROP"; the list's buttons post BTNADDSTATIC_CLICK, BTNSTATICEDIT_CLICK, BTNSTATICDEL_CLICK, the
+     user-input list BTNDELETEINDEX_CLICK, BTNDELETEALLINDEX_CLICK; "Add from file" opens PropFromFile, whose OK posts
+     ADDFROMCSV♠<column>♠<import the first row too>. Once saved, the page that opened it is told (IndexSaved(name): the
+     profile page adds it to its list; else a "REFRESH" post-back). --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>Index</title><link rel="stylesheet" href="css/site.css" />
@@ -49,7 +51,7 @@ function NumericMaskChanged(mask) {
     <dx:ASPxCheckBox ID="chkDocRelation" runat="server" Text="Relate documents of the same value" /><dx:ASPxImage ID="ASPxImage1" runat="server" />
     <dx:ASPxLabel ID="ASPxLabel3" runat="server" /><br />
     <dx:ASPxCheckBox ID="chkInheritIndex" runat="server" Text="Inherited" /><dx:ASPxImage ID="ASPxImage2" runat="server" /><br />
-    <fieldset><legend><dx:ASPxRadioButton ID="rdgUserInput" runat="server" GroupName="rdgKind" Text="User input" /></legend>
+    <fieldset><legend><dx:ASPxRadioButton ID="rdgUserInput" runat="server" GroupName="rdgKind" Text="User input" ClientSideEvents-CheckedChanged="function(s){ if (s.GetChecked()) Post('PROPVALTOUI'); }" /></legend>
       <dx:ASPxLabel ID="lblDatatype" runat="server" Text="Data type" /> <dx:ASPxComboBox ID="cmbDataType" runat="server" ClientSideEvents-SelectedIndexChanged="function(){DataTypeChanged(document.getElementById('cmbDataType').value);}" />
       <dx:ASPxCheckBox ID="chkUnqVal" runat="server" Text="Unique values" />
       <div id="divUserText" runat="server">
@@ -73,10 +75,10 @@ function NumericMaskChanged(mask) {
         <dx:ASPxButton ID="btnDelMask" runat="server" Text="Remove mask" AutoPostBack="false" />
       </div>
     </fieldset>
-    <fieldset><legend><dx:ASPxRadioButton ID="rdgStatic" runat="server" GroupName="rdgKind" Text="Static values" /></legend>
+    <fieldset><legend><dx:ASPxRadioButton ID="rdgStatic" runat="server" GroupName="rdgKind" Text="Static values" ClientSideEvents-CheckedChanged="function(s){ if (s.GetChecked()) Post('PROPVALTOST'); }" /></legend>
       <dx:ASPxLabel ID="lblstatic1" runat="server" Text="Value" /> <dx:ASPxTextBox ID="txtStatic" runat="server" />
       <dx:ASPxButton ID="btnaddstatic" runat="server" Text="Add" AutoPostBack="false" ClientSideEvents-Click="function(){Post('BTNADDSTATIC_CLICK');}" />
-      <dx:ASPxButton ID="btnaddfromfile" runat="server" Text="Add from file" AutoPostBack="false" />
+      <dx:ASPxButton ID="btnaddfromfile" runat="server" Text="Add from file" AutoPostBack="false" ClientSideEvents-Click="function(){_GeneralWindowNoRefresh.SetContentUrl('PropFromFile.aspx'); _GeneralWindowNoRefresh.Show();}" />
       <dx:ASPxListBox ID="lstStaticProps" runat="server" />
       <dx:ASPxButton ID="btnstaticEdit" runat="server" Text="Edit" AutoPostBack="false" ClientSideEvents-Click="function(){Post('BTNSTATICEDIT_CLICK');}" />
       <dx:ASPxButton ID="btnstaticDel" runat="server" Text="Delete" AutoPostBack="false" ClientSideEvents-Click="function(){Post('BTNSTATICDEL_CLICK');}" />
@@ -105,7 +107,7 @@ function NumericMaskChanged(mask) {
     <dx:ASPxProgressBar ID="pbProgressing" runat="server" /><dx:ASPxButton ID="ASPxButton1" runat="server" Text="Cancel" AutoPostBack="false" />
   </dx:PopupControlContentControl></dx:ASPxPopupControl>
   <dx:ASPxPanel ID="pnlProgressingInfo" runat="server"><dx:PanelContent ID="PanelContent4" runat="server" /></dx:ASPxPanel>
-  <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
+  <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server" ClientInstanceName="_GeneralWindowNoRefresh"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
 </form>
 </body>
 </html>

@@ -3,7 +3,7 @@
 <%@ Register Src="~/Controls/UCAttachment.ascx" TagPrefix="uc" TagName="Attachment" %>
 <%-- A signature request of the PDF files LOC (CreateSignRequest.aspx?LOC=<file ids>&MODE=N): password, expiry,
      recipients in order (a new recipient is posted to the grid GRDRecep as "INSERTROW|RecptName=..&RecptEmail=.."),
-     message and the users notified. Send posts back "SEND"; "LoadTemplate#<id>", "SAVEASTEMPLATE<name>|<security>",
+     message and the users notified. Send posts back "SEND"; "LoadTemplate#<id>", "SAVEASTEMPLATE|<name>|<security>" (frmSignNameTemplate),
      "DELETETEMPLATE<id>", "AddUser::ids::names::notify::control", "RemoveItem##control##value", "ADDMORE##ids" are
      the page's other post-backs. --%>
 <!DOCTYPE html>
@@ -85,7 +85,7 @@
       </table>
     </td>
   </tr></table>
-  <dx:ASPxButton ID="btnSaveAsTemplate" runat="server" Text="Save as template" AutoPostBack="false" ClientSideEvents-Click="function(){var n=prompt('Template name');if(n)__doPostBack('','SAVEASTEMPLATE'+n+'|0');}" />
+  <dx:ASPxButton ID="btnSaveAsTemplate" runat="server" Text="Save as template" AutoPostBack="false" ClientSideEvents-Click="function(){WinDocBrowser.SetHeaderText('Save as template');WinDocBrowser.SetContentUrl('frmSignNameTemplate.aspx');WinDocBrowser.Show();}" />
   <dx:ASPxButton ID="btnSend" runat="server" Text="Send" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('','SEND');}" />
   <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(){CloseRequestWindow();}" />
   <dx:ASPxPopupControl ID="WinDocBrowser" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>

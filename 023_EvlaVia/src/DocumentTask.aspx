@@ -3,7 +3,8 @@
 <%-- DocumentTask (TaskType P personal, TO task out, TI task in; TID: the task, empty for a new one; FID/FNAME/ICON:
      the documents to attach): a task's properties, reminder, repeat, members, next action and notes, in their plainest
      working markup. Postback arguments: RefreshTaskNotes, RefreshTaskMembers, AddDocs::ids::names::icons,
-     RemoveDocs::id::name, CheckOut::file::folder, UndoCheckOut##file##folder. --%>
+     RemoveDocs::id::name, CheckOut::file::folder, UndoCheckOut##file##folder. A document checked out by another user
+     offers Request check-in (RequestCheckIn.aspx in WinCheckInFile). --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>Task</title><link rel="stylesheet" href="css/site.css" />
@@ -16,6 +17,8 @@
   function UpdateNotes() { __doPostBack('', 'RefreshTaskNotes'); }
   function UpdateMembers() { __doPostBack('', 'RefreshTaskMembers'); }
   function EditFavourites() { OpenWindow('TaskMembers.aspx', 'TaskMembers'); }
+  // a document checked out by someone else (CHECKEDOUT "CO"): ask its holder to check it in (a task for him)
+  function RequestCheckIn(id, name) { WinCheckInFile.SetContentUrl('RequestCheckIn.aspx?FFID=' + encodeURIComponent(id) + '&FILENAME=' + encodeURIComponent(name)); WinCheckInFile.Show(); }
 </script></head>
 <body>
 <form id="form1" runat="server">
@@ -37,7 +40,8 @@
     <dx:ASPxHyperLink ID="ASPxHyperLink1" runat="server" Text="Add documents" NavigateUrl="javascript:OpenWindow('DocumentBrowser.aspx', 'DocBrowser');" />
     <asp:Label ID="LblAssignedBy" runat="server" />
     <asp:UpdatePanel ID="UpdatePanel1" runat="server" UpdateMode="Conditional" OnUnload="UpdatePanel1_Unload"><ContentTemplate>
-      <dx:ASPxDataView ID="DVDocs" runat="server"><ItemTemplate><span class="taskdoc"><%# Eval("FILENAME") %></span></ItemTemplate></dx:ASPxDataView>
+      <dx:ASPxDataView ID="DVDocs" runat="server"><ItemTemplate><span class="taskdoc"><%# Eval("FILENAME") %></span><asp:PlaceHolder runat="server" Visible='<%# "CO".Equals(Eval("CHECKEDOUT")) %>'>
+        <a href="#" data-id='<%# HttpUtility.HtmlAttributeEncode(Eval("FILEID").ToString()) %>' data-name='<%# HttpUtility.HtmlAttributeEncode(Eval("FILENAME").ToString()) %>' onclick="RequestCheckIn(this.getAttribute('data-id'), this.getAttribute('data-name')); return false;">Request check-in</a></asp:PlaceHolder></ItemTemplate></dx:ASPxDataView>
       <asp:HiddenField ID="HdnFileIDs" runat="server" /><asp:HiddenField ID="HdnAddedFileNames" runat="server" /><asp:HiddenField ID="HdnRemovedFileNames" runat="server" />
     </ContentTemplate></asp:UpdatePanel>
   </dx:ASPxRoundPanel>

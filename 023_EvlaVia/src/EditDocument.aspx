@@ -13,8 +13,11 @@
   function RibbonCommand(s, e) {
     var name = e.item.name;
     if (name == 'SAVE' || name == 'CHECKIN') __doPostBack('callbackMain1', name + '_' + (document.querySelector('[name="xlsViewer$Id"]') ? 'XLS' : 'RTF'));
-    else if (name == 'CLOSE') { if (window.opener) window.close(); else history.back(); }
+    else if (name == 'CLOSE') EditDone();
   }
+  // the editor done (Close; Check in once saved): the explorer's window that holds it closes and lists the folder again
+  function EditDone() { if (parent != window && parent.GeneralWindowEditDocument) { parent.GeneralWindowEditDocument.Hide(); parent.RefreshGrid(); } else if (window.opener) window.close(); else history.back(); }
+  window.addEventListener('load', function () { var r = document.querySelector('[name$="hdnResult"]'); if (r && r.value == 'CHECKIN') EditDone(); });
 </script></head>
 <body>
 <form id="form1" runat="server">

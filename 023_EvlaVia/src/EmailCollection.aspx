@@ -3,7 +3,11 @@
 <%-- An address-book entry (?MODE=NEW|EDIT&ID=<id>&FROMMAIN=true|false): name, e-mail, company and whether others see it; "SAVE_EMAIL" saves it through JalraVex's EMAILCOLLECTION. --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
-<head runat="server"><title>Address book</title><link rel="stylesheet" href="css/site.css" /></head>
+<head runat="server"><title>Address book</title><link rel="stylesheet" href="css/site.css" />
+<script type="text/javascript">
+  // saved: the address book that opened it lists its entries again
+  function Win_Close() { if (window.opener && window.opener.gdEmailList) window.opener.gdEmailList.PerformCallback('REFRESH'); window.close(); }
+</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />

@@ -7,8 +7,8 @@
 <head runat="server"><title>Document status</title><link rel="stylesheet" href="css/site.css" />
 <script type="text/javascript">
   function HideProcessWindow() { }
-  var _GeneralWindowNoRefresh = { Hide: function () { if (window.opener) window.close(); } };
-  function OpenSecurity() { window.open('AddSecurity.aspx?FLAG=Y&SEID=' + encodeURIComponent(document.getElementById('hdnSecurityTemplateID').value), 'Security'); }
+  // Configure: the status's users and groups (the session's dtSecurity, which Save reads) in ConfigWorkflowSecurity
+  function OpenSecurity() { _GeneralWindowNoRefresh.SetHeaderText('Security'); _GeneralWindowNoRefresh.SetContentUrl('ConfigWorkflowSecurity.aspx'); _GeneralWindowNoRefresh.Show(); }
 </script></head>
 <body>
 <form id="form1" runat="server">
@@ -32,7 +32,7 @@
     <dx:ASPxButton ID="btnSave" runat="server" Text="Save" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ __doPostBack('', 'Save'); }" /></dx:ASPxButton>
     <dx:ASPxButton ID="btnCencel" runat="server" Text="Cancel" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ parent._GeneralWindowNoRefresh.Hide(); }" /></dx:ASPxButton>
   </ContentTemplate></asp:UpdatePanel>
-  <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl2" runat="server" /></dx:ASPxPopupControl>
+  <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server" ClientInstanceName="_GeneralWindowNoRefresh"><dx:PopupControlContentControl ID="PopupControlContentControl2" runat="server" /></dx:ASPxPopupControl>
   <asp:HiddenField ID="hdnSecurityTemplateID" runat="server" />
 </form>
 </body>

@@ -29,7 +29,7 @@ function PickedProfile() { var r = document.querySelector('#gvProfile input[name
     <dx:ASPxLabel ID="lblType" runat="server" Text="Type" />
     <dx:ASPxLabel ID="lblFileFolder" runat="server" Text=":" />
     <dx:ASPxLabel ID="txtType" runat="server" />
-    <asp:LinkButton ID="lnkDetails" runat="server" Text="Details" />
+    <asp:LinkButton ID="lnkDetails" runat="server" Text="Details" OnClientClick="window.open('FilesCountByFolder.aspx?ID=' + encodeURIComponent(new URLSearchParams(location.search).get('FID')), 'FilesCount'); return false;" />
     <dx:ASPxLabel ID="lblLocation" runat="server" Text="Location" />
     <dx:ASPxTextBox ID="txtLocation" runat="server" /><br />
     <dx:ASPxLabel ID="lblSize" runat="server" Text="Size" />

@@ -3,7 +3,11 @@
 <%-- RequestCheckIn: asks the user who holds a checked-out document for it back (a task); "Send" posts the argument "Add". --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
-<head runat="server"><title>RequestCheckIn</title><link rel="stylesheet" href="css/site.css" /></head>
+<head runat="server"><title>RequestCheckIn</title><link rel="stylesheet" href="css/site.css" />
+<script type="text/javascript">
+  // Cancel, and Send once the task is made: closes the task page's WinCheckInFile
+  function btnCancel_Click() { if (parent != window && parent.WinCheckInFile) parent.WinCheckInFile.Hide(); else if (window.opener) window.close(); }
+</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
@@ -20,7 +24,7 @@
       <dx:ListEditItem Text="High" Value="H" /><dx:ListEditItem Text="Normal" Value="N" />
     </Items></dx:ASPxRadioButtonList>
     <dx:ASPxButton ID="btnSend" runat="server" Text="Send" AutoPostBack="false"><ClientSideEvents Click="function(s,e){ __doPostBack('', 'Add'); }" /></dx:ASPxButton>
-    <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" />
+    <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ btnCancel_Click(); }" />
   </ContentTemplate></asp:UpdatePanel>
 </form>
 </body>

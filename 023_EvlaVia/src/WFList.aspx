@@ -13,12 +13,19 @@
     _GeneralWindowWFList.SetContentUrl('WFNewWorkflow.aspx?MODE=' + mode + (mode == 'E' ? '&WFID=' + GrdMain.GetRowKey(i) : ''));
     _GeneralWindowWFList.Show();
   }
+  // New (designer), and the workflow window's Designer, open the graphical designer in the explorer's designer window
+  // (closed, it fills this list again)
+  function OpenDesigner(mode, id) {
+    _GeneralWindowWFList.Hide();
+    parent._GeneralWindowWFDesigner.SetContentUrl('Workflow_Designer.aspx?MODE=' + mode + (id ? '&WFID=' + encodeURIComponent(id) : ''));
+    parent._GeneralWindowWFDesigner.Show();
+  }
   function CloseWorkflowPage(r) { _GeneralWindowWFList.Hide(); if (r != 'F') __doPostBack('', 'REFRESHGRID'); }
 </script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
-  <dx:ASPxMenu ID="mnuNewWF" runat="server" ClientSideEvents-ItemClick="function(s,e){ OpenWorkflow('N'); }"><Items><dx:MenuItem Name="TINEWDESIGNER" Text="New (designer)" /><dx:MenuItem Name="TINEWMANUAL" Text="New" /></Items></dx:ASPxMenu>
+  <dx:ASPxMenu ID="mnuNewWF" runat="server" ClientSideEvents-ItemClick="function(s,e){ if (e.item.name == 'TINEWDESIGNER') OpenDesigner('N'); else OpenWorkflow('N'); }"><Items><dx:MenuItem Name="TINEWDESIGNER" Text="New (designer)" /><dx:MenuItem Name="TINEWMANUAL" Text="New" /></Items></dx:ASPxMenu>
   <dx:ASPxMenu ID="mnuEditWF" runat="server" ClientSideEvents-ItemClick="function(s,e){ OpenWorkflow('E'); }"><Items><dx:MenuItem Name="EditWF" Text="Edit" /></Items></dx:ASPxMenu>
   <dx:ASPxMenu ID="mnuDeleteWF" runat="server" ClientSideEvents-ItemClick="function(s,e){ if (GrdMain.GetFocusedRowIndex() >= 0 &amp;&amp; confirm('Delete the workflow?')) callbackMain.PerformCallback('DeleteWF'); }"><Items><dx:MenuItem Name="TIDelete" Text="Delete" /></Items></dx:ASPxMenu>
   <dx:ASPxMenu ID="mnuCrCopy" runat="server" ClientSideEvents-ItemClick="function(s,e){ if (GrdMain.GetFocusedRowIndex() >= 0) callbackMain.PerformCallback('CreateCopy'); }"><Items><dx:MenuItem Name="TICrCopy" Text="Create copy" /></Items></dx:ASPxMenu>

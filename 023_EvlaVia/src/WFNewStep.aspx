@@ -17,7 +17,8 @@
     _WinDocBrowser.SetContentUrl('AddWFUser.aspx?OPENFOR=' + openFor + '&SHOWUSER=true&ONLYUSERS=true&ITEMLIST=');
     _WinDocBrowser.Show();
   }
-  function BrowseFor(list) { var f = { AttachParticipants: 'STEPPARTICIPANTS', AttachToBefore: 'BEFORE', AttachToAfter: 'AFTER' }[list]; if (f) BrowseUsers(f); }
+  // Add under Reference documents opens the document picker, whose Select posts "AddDocs::<ids>::<names>::<icons>" here
+  function BrowseFor(list) { if (list == 'AttachRefDocs') { _WinDocBrowser.SetContentUrl('DocumentBrowser.aspx?openmode=3'); _WinDocBrowser.Show(); return; } var f = { AttachParticipants: 'STEPPARTICIPANTS', AttachToBefore: 'BEFORE', AttachToAfter: 'AFTER' }[list]; if (f) BrowseUsers(f); }
   function SelectedTrans() { var i = GrdTrans.GetFocusedRowIndex(); return i < 0 ? null : GrdTrans.GetRowKey(i); }
   function OpenTrans(mode) {
     var id = SelectedTrans();

@@ -9,16 +9,23 @@
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>Transition</title><link rel="stylesheet" href="css/site.css" />
 <script type="text/javascript">
-  // Save posts "SAVETRANS"; the code-behind answers CloseTransPage('T') when the transition is kept
+  // Save asks the page's own check first (IsDuplicateTransition: a name another transition of the step has is refused),
+  // then posts "SAVETRANS"; the code-behind answers CloseTransPage('T') when the transition is kept
+  function SaveTrans() {
+    PageMethods.IsDuplicateTransition(txtActionName.GetText(), function (r) { if (r == 'T') alert('This step already has a transition with this name.'); else __doPostBack('', 'SAVETRANS'); });
+  }
   function HideProcessWindow() { }
   function CloseTransPage(r) { if (parent != window && parent.CloseTransPage) parent.CloseTransPage(r); }
   // Mandatory indexes "...": WFMandatoryIndex picks a profile's indexes ("<profile>♠<ids>", kept in hdnMadatoryIndex)
   function OpenMandatoryIndex() { _GeneralWindowNoRefresh.SetHeaderText('Mandatory indexes'); _GeneralWindowNoRefresh.SetContentUrl('WFMandatoryIndex.aspx?SELVAL=' + encodeURIComponent(document.getElementById('hdnMadatoryIndex').value)); _GeneralWindowNoRefresh.Show(); }
   function SetMandatoryIndex(v) { document.getElementById('hdnMadatoryIndex').value = v; _GeneralWindowNoRefresh.Hide(); }
+  // Others: WFNonmemberEmail edits the non-members' addresses (hdnEmail, shown as the button's tooltip); its OK hands them back
+  function OpenNonmemberEmail() { _GeneralWindowNoRefresh.SetHeaderText('E-mail'); _GeneralWindowNoRefresh.SetContentUrl('WFNonmemberEmail.aspx?EMAIL=' + encodeURIComponent(document.getElementById('hdnEmail').value)); _GeneralWindowNoRefresh.Show(); }
+  function SetNonmemberEmail(v) { document.getElementById('hdnEmail').value = v; document.getElementById('btnEmail').title = v; _GeneralWindowNoRefresh.Hide(); }
 </script></head>
 <body>
 <form id="form1" runat="server">
-  <asp:ScriptManager ID="ScriptManager1" runat="server" />
+  <asp:ScriptManager ID="ScriptManager1" runat="server" EnablePageMethods="true" />
   <asp:UpdatePanel ID="UpdateTab" runat="server" UpdateMode="Conditional" OnUnload="UP_Unload"><ContentTemplate>
     <asp:HiddenField ID="hdnMadatoryIndex" runat="server" />
     <dx:ASPxLabel ID="ASPxLabel1" runat="server" Text="Action" /> <dx:ASPxTextBox ID="txtActionName" runat="server" /><br />
@@ -46,7 +53,7 @@
   <asp:UpdatePanel ID="upTo" runat="server" UpdateMode="Conditional" OnUnload="UP_Unload"><ContentTemplate>
     <dx:ASPxLabel ID="ASPxLabel7" runat="server" Text="Notify" /> <dx:ASPxLabel ID="ASPxLabel3" runat="server" />
     <uc:Attachment ID="AttachTo" runat="server" />
-    <dx:ASPxButton ID="btnEmail" runat="server" Text="Others" AutoPostBack="false" /> <asp:HiddenField ID="hdnEmail" runat="server" />
+    <dx:ASPxButton ID="btnEmail" runat="server" Text="Others" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ OpenNonmemberEmail(); }" /> <asp:HiddenField ID="hdnEmail" runat="server" />
     <dx:ASPxLabel ID="ASPxLabel4" runat="server" Text="Subject" /> <dx:ASPxTextBox ID="txtSubject" runat="server" />
     <dx:ASPxCheckBox ID="chkAttachDoc" runat="server" Text="Attach the documents" />
     <dx:ASPxCheckBox ID="chkExtIncludeWf" runat="server" Text="Include the workflow's details" />
@@ -54,7 +61,7 @@
   </ContentTemplate></asp:UpdatePanel>
   <asp:UpdatePanel ID="UpdatePanel3" runat="server" UpdateMode="Conditional" OnUnload="UP_Unload"><ContentTemplate>
     <dx:ASPxLabel ID="ASPxLabel24" runat="server" />
-    <dx:ASPxButton ID="btnSave" runat="server" Text="Save" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ __doPostBack('', 'SAVETRANS'); }" />
+    <dx:ASPxButton ID="btnSave" runat="server" Text="Save" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ SaveTrans(); }" />
     <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ CloseTransPage('F'); }" />
   </ContentTemplate></asp:UpdatePanel>
   <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server" ClientInstanceName="_GeneralWindowNoRefresh" HeaderText="Digital signature"><dx:PopupControlContentControl ID="PopupControlContentControl3" runat="server" /></dx:ASPxPopupControl>

@@ -28,13 +28,17 @@
   function StepAction(arg) { if (!SelectedStep()) { alert('Select a step.'); return; } __doPostBack('', arg + '##' + SelectedStep()); }
   function CloseStepPage(r) { _GeneralWindowNewWorkflow.Hide(); if (r == 'T') __doPostBack('', 'SAVESTEP'); }
   function CloseWorkflowPage(r) { if (parent != window && parent.CloseWorkflowPage) parent.CloseWorkflowPage(r); else if (r != 'F') alert('The workflow is saved.'); }
+  // Save asks the page's own check first (IsDuplicateWorkflow): a name another workflow has is refused
+  function SaveWorkflow() {
+    PageMethods.IsDuplicateWorkflow(txtWFName.GetText(), function (r) { if (r == 'T') alert('A workflow with this name already exists.'); else __doPostBack('', 'SAVEWORKFLOW'); });
+  }
   function ConfirmValidate(reason) {
     if (confirm('The workflow is not complete (' + reason.replace(/\u2660/g, ': ') + ').\nSave it anyway, marked as not valid?')) __doPostBack('', 'COMMIT');
   }
 </script></head>
 <body>
 <form id="form1" runat="server">
-  <asp:ScriptManager ID="ScriptManager1" runat="server" />
+  <asp:ScriptManager ID="ScriptManager1" runat="server" EnablePageMethods="true" />
   <dx:ASPxLoadingPanel ID="lpWF" runat="server" />
   <asp:UpdatePanel ID="UpdateTab" runat="server" UpdateMode="Conditional" OnUnload="UP_Unload"><ContentTemplate>
   <dx:ASPxPageControl ID="pageControlWF" runat="server" />
@@ -60,7 +64,7 @@
       </dx:ASPxGridView>
       <dx:ASPxButton ID="cmdUp" runat="server" Text="Up" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ StepAction('MOVESTEPUP'); }" />
       <dx:ASPxButton ID="cmdDown" runat="server" Text="Down" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ StepAction('MOVESTEPDOWN'); }" />
-      <dx:ASPxButton ID="btnDesigner" runat="server" Text="Designer" AutoPostBack="false" />
+      <dx:ASPxButton ID="btnDesigner" runat="server" Text="Designer" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ if (parent.OpenDesigner) parent.OpenDesigner('E', new URLSearchParams(location.search).get('WFID')); }" />
       <dx:ASPxButton ID="btnNewStep" runat="server" Text="New step" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ OpenStep('N'); }" />
       <dx:ASPxButton ID="btnEditStep" runat="server" Text="Edit step" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ OpenStep('E'); }" />
       <dx:ASPxButton ID="btnDelStep" runat="server" Text="Delete step" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ StepAction('DELETESTEP'); }" />
@@ -88,7 +92,7 @@
   <dx:ASPxComboBox ID="lkpProfile" runat="server" />
   <dx:ASPxLabel ID="ASPxLabel17" runat="server" /> <dx:ASPxLabel ID="ASPxLabel24" runat="server" />
   </ContentTemplate></asp:UpdatePanel>
-  <dx:ASPxButton ID="btnOK" runat="server" Text="Save" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ __doPostBack('', 'SAVEWORKFLOW'); }" />
+  <dx:ASPxButton ID="btnOK" runat="server" Text="Save" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ SaveWorkflow(); }" />
   <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ CloseWorkflowPage('F'); }" />
   <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl3" runat="server" /></dx:ASPxPopupControl>
   <dx:ASPxPopupControl ID="GeneralWindowNewWorkflow" runat="server" ClientInstanceName="_GeneralWindowNewWorkflow" HeaderText="Step" />

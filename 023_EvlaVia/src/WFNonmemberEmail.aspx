@@ -11,7 +11,7 @@
     document.getElementById('hdnEmail').value = v;
     if (window.parent && window.parent !== window && window.parent.SetNonmemberEmail) window.parent.SetNonmemberEmail(v);
   }
-  function btnClose_Click(s, e) { if (window.parent && window.parent !== window && window.parent.HideProcessWindow) window.parent.HideProcessWindow(); else window.close(); }
+  function btnClose_Click(s, e) { if (window.parent && window.parent !== window && window.parent.HideProcessWindow) { window.parent.HideProcessWindow(); if (parent._GeneralWindowNoRefresh) parent._GeneralWindowNoRefresh.Hide(); } else window.close(); }
 </script></head>
 <body>
 <form id="form1" runat="server">

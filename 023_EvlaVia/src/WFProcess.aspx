@@ -3,13 +3,22 @@
 <%@ Register Src="Controls/UCAttachment.ascx" TagPrefix="uc" TagName="Attachment" %>
 <%-- A participant acts on a workflow's step (WFProcess.aspx?WFID=<instance>&TREETAG=<WFLOWATM|WFLOWPBM|WFLOWMW>):
      its documents, participants, instructions and notes; the post-back "COMMIT##<transition>##<SIGN or not>"
-     takes the transition (commit). --%>
+     takes the transition (commit); "SHOWATTACHMENT##<transition>" (a transition chosen in the list) shows what it asks. --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>Workflow step</title><link rel="stylesheet" href="css/site.css" />
 <script type="text/javascript">
-  // OK posts "COMMIT##<transition>##"; the transition is the one the shown chooser holds (list, drop-down or the one check box)
+  // OK posts "COMMIT##<transition>##"; the transition is the one the shown chooser holds (list, drop-down or the one check box).
+  // A transition that asks the password (hdnPasswordRequired) or signs a PDF (hdnDigitallySign, hdnblnFoundPDF) first
+  // opens WFPwdMsg (MODE=USER or SIGN) in GeneralWindowNoRefresh; its answer closePasswordForm(1, mode) commits (SIGN signs).
   function HideProcessWindow() { }
+  function Commit() {
+    var t = SelectedTransition() || '', v = function (id) { return document.getElementById(id).value == 'True'; };
+    var mode = v('hdnDigitallySign') && v('hdnblnFoundPDF') ? 'SIGN' : v('hdnPasswordRequired') ? 'USER' : null;
+    if (!t || !mode) { __doPostBack('', 'COMMIT##' + t + '##'); return; }
+    _GeneralWindowNoRefresh.SetContentUrl('WFPwdMsg.aspx?MODE=' + mode); _GeneralWindowNoRefresh.Show();
+  }
+  function closePasswordForm(r, mode) { _GeneralWindowNoRefresh.Hide(); if (r == 1) __doPostBack('', 'COMMIT##' + (SelectedTransition() || '') + '##' + (mode == 'SIGN' ? 'SIGN' : '')); }
   function BrowseUsers(openFor) {
     _WinDocBrowser.SetContentUrl('AddWFUser.aspx?OPENFOR=' + openFor + '&SHOWUSER=true&ONLYUSERS=true&ITEMLIST=');
     _WinDocBrowser.Show();
@@ -56,10 +65,10 @@
   <asp:UpdatePanel ID="upNextAction" runat="server" UpdateMode="Conditional"><ContentTemplate>
     <dx:ASPxRoundPanel ID="pnlUserAction" runat="server" HeaderText="Action">
 
-        <dx:ASPxRadioButtonList ID="rdTransition" runat="server" ClientInstanceName="rdTransition" />
+        <dx:ASPxRadioButtonList ID="rdTransition" runat="server" ClientInstanceName="rdTransition" ClientSideEvents-SelectedIndexChanged="function(s,e){ __doPostBack('', 'SHOWATTACHMENT##' + s.GetValue()); }" />
         <dx:ASPxCheckBox ID="chkTransition" runat="server" ClientInstanceName="chkTransition" />
         <dx:ASPxLabel ID="lblTrans" runat="server" Text="Next step" />
-        <dx:ASPxComboBox ID="cmbTransition" runat="server" ClientInstanceName="cmbTransition" />
+        <dx:ASPxComboBox ID="cmbTransition" runat="server" ClientInstanceName="cmbTransition" ClientSideEvents-SelectedIndexChanged="function(s,e){ __doPostBack('', 'SHOWATTACHMENT##' + s.GetValue()); }" />
         <dx:ASPxLabel ID="lblparticipant" runat="server" Text="Participants" />
         <asp:UpdatePanel ID="UpdNextParti" runat="server" UpdateMode="Conditional"><ContentTemplate><uc:Attachment ID="NextStepParti" runat="server" /></ContentTemplate></asp:UpdatePanel>
         <dx:ASPxLabel ID="lblCompletesWF" runat="server" />
@@ -79,10 +88,10 @@
   <asp:HiddenField ID="hdnblnFoundPDF" runat="server" />
   <dx:ASPxCheckBox ID="chkTakeOwnership" runat="server" Text="Take ownership" />
   <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="btnCancel_Click" />
-  <dx:ASPxButton ID="btnOk" runat="server" Text="OK" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ __doPostBack('', 'COMMIT##' + (SelectedTransition() || '') + '##'); }" />
+  <dx:ASPxButton ID="btnOk" runat="server" Text="OK" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ Commit(); }" />
   <dx:ASPxHiddenField ID="hdnWFProcess" runat="server" />
   <dx:ASPxPopupControl ID="WinDocBrowser" runat="server" ClientInstanceName="_WinDocBrowser" HeaderText="Users" />
-  <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
+  <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server" ClientInstanceName="_GeneralWindowNoRefresh" HeaderText="Confirm"><dx:PopupControlContentControl ID="PopupControlContentControl5" runat="server" /></dx:ASPxPopupControl>
   <dx:ASPxCallbackPanel ID="cbPnlMenu" runat="server" OnCallback="cbPnlMenu_Callback" ClientSideEvents-EndCallback="function(s,e){ if (s.cp_JSPROP == 'WFATTACHMENT') MnuGrid.Show(); }">
     <dx:ASPxPopupMenu ID="MnuGrid" runat="server" ClientSideEvents-ItemClick="function(s,e){ s.Hide(); window.open('DownloadFile.aspx?FLID=' + encodeURIComponent(e.item.name) + '&amp;EVENT=3', '_blank'); }" />
   </dx:ASPxCallbackPanel>

@@ -7,10 +7,11 @@
 <head runat="server"><title>Confirm</title><link rel="stylesheet" href="css/site.css" />
 <script type="text/javascript">
   function btnok_user_Click(s, e) { __doPostBack('', 'USER_OK_CLICK'); }
-  function btnCancel_Click(s, e) { if (window.parent && window.parent !== window && window.parent.HideProcessWindow) window.parent.HideProcessWindow(); else window.close(); }
+  function btnCancel_Click(s, e) { if (window.parent && window.parent !== window && window.parent.HideProcessWindow) { window.parent.HideProcessWindow(); if (parent._GeneralWindowNoRefresh) parent._GeneralWindowNoRefresh.Hide(); } else window.close(); }
 </script></head>
 <body>
 <form id="form1" runat="server">
+  <asp:ScriptManager ID="ScriptManager1" runat="server" />
   <dx:ASPxPanel ID="pnlMsg" runat="server">
     <dx:ASPxLabel ID="lblComment" runat="server" Text="Comment" />
     <dx:ASPxMemo ID="txtComment" runat="server" />

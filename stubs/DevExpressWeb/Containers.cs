@@ -111,6 +111,15 @@ namespace DevExpress.Web
     public class ASPxRibbon : ASPxWebControl
     {
         public Collection<RibbonTab> Tabs { get; } = new Collection<RibbonTab>();
+        // the items' enabled states are kept across post-backs, as the real ribbon keeps them in its view state
+        IEnumerable<RibbonItemBase> Items() { return Tabs.SelectMany(t => t.Groups).SelectMany(g => g.Items); }
+        protected override object SaveViewState() { return new Pair(base.SaveViewState(), Items().Select(i => i.ClientEnabled).ToArray()); }
+        protected override void LoadViewState(object state)
+        {
+            var p = (Pair)state; base.LoadViewState(p.First);
+            var items = Items().ToList(); var on = (bool[])p.Second;
+            for (int i = 0; i < on.Length && i < items.Count; i++) items[i].ClientEnabled = on[i];
+        }
         // the tabs' items as buttons; a click runs the page's CommandExecuted handler with the item's name
         protected override void RenderContents(HtmlTextWriter writer)
         {

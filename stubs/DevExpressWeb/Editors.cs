@@ -422,6 +422,7 @@ namespace DevExpress.Web
         public override bool LoadPostData(string postDataKey, NameValueCollection postCollection)
         {
             var posted = postCollection.GetValues(postDataKey) ?? new string[0];
+            TakeKept();   // a bound list keeps its items across post-backs, as the real list box does
             foreach (var i in Items) i.Selected = posted.Contains(Convert.ToString(i.Value));
             return base.LoadPostData(postDataKey, postCollection);
         }

@@ -29,7 +29,7 @@ namespace DevExpress.Web
             return ShownItems.Any(i => i.Value != null && !i.Value.GetType().IsSerializable) ? new object[0] : items;   // only items the view state can hold
         }
         void RestoreKept() { foreach (var i in kept) Items.Add(i); kept = null; }
-        /// <summary>The kept items made the list's again (a check list's posted ticks are its items').</summary>
+        /// <summary>The kept items made the list's again (a check list's or list box's posted ticks are its items').</summary>
         internal void TakeKept() { if (Items.Count == 0 && !Items.Touched && kept != null) RestoreKept(); }
         void LoadKept(object[] items) { if (items.Length > 0) kept = items.Cast<object[]>().Select(i => new ListEditItem((string)i[0], i[1], (string)i[2])).ToArray(); }
     }

@@ -25,6 +25,25 @@ namespace DevExpress.Web.Office
         public static void CloseAllDocuments() { lock (open) open.Clear(); }
         public static bool IsOpen(string documentId) { lock (open) return open.Contains(documentId); }
         internal static void RaiseAutoSaving(IDocumentInfo doc) { AutoSaving?.Invoke(doc, new DocumentSavingEventArgs(doc.DocumentId)); }
+        // An editor's open document as hidden fields (its id, format and bytes), and in a text area where it is text.
+        internal static void Render(System.Web.UI.HtmlTextWriter writer, string uniqueId, string id, object format, byte[] content, bool text)
+        {
+            foreach (var f in new[] { new[] { "$Id", id }, new[] { "$Fmt", Convert.ToString(format) }, new[] { "$B64", content == null ? "" : Convert.ToBase64String(content) } })
+            {
+                writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Type, "hidden");
+                writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Name, uniqueId + f[0]);
+                writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Value, f[1] ?? "");
+                writer.RenderBeginTag(System.Web.UI.HtmlTextWriterTag.Input);
+                writer.RenderEndTag();
+            }
+            if (!text) return;
+            writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Name, uniqueId + "$Text");
+            writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Rows, "20");
+            writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Cols, "100");
+            writer.RenderBeginTag(System.Web.UI.HtmlTextWriterTag.Textarea);
+            writer.WriteEncodedText(content == null ? "" : System.Text.Encoding.UTF8.GetString(content));
+            writer.RenderEndTag();
+        }
     }
 }
 
@@ -44,7 +63,7 @@ namespace DevExpress.Web.ASPxSpreadsheet
         public byte[] SaveCopy(object format) { return Content; }
         public void SaveCopy(System.IO.Stream stream, object format) { if (Content != null) stream.Write(Content, 0, Content.Length); }
         // The opened document goes to the browser and back with each post-back (its id, format and bytes); no cell editing
-        // runs here.
+        // runs here, but a CSV sheet is edited as text in a text area.
         protected override void OnLoad(EventArgs e)
         {
             base.OnLoad(e);
@@ -53,19 +72,10 @@ namespace DevExpress.Web.ASPxSpreadsheet
             DocumentId = form[UniqueID + "$Id"];
             string fmt = form[UniqueID + "$Fmt"];
             if (DocumentFormat == null && !string.IsNullOrEmpty(fmt)) DocumentFormat = fmt;
-            Content = Convert.FromBase64String(form[UniqueID + "$B64"] ?? "");
+            Content = IsText ? System.Text.Encoding.UTF8.GetBytes(form[UniqueID + "$Text"] ?? "") : Convert.FromBase64String(form[UniqueID + "$B64"] ?? "");
         }
-        protected override void RenderContents(System.Web.UI.HtmlTextWriter writer)
-        {
-            foreach (var f in new[] { new[] { "$Id", DocumentId }, new[] { "$Fmt", Convert.ToString(DocumentFormat) }, new[] { "$B64", Content == null ? "" : Convert.ToBase64String(Content) } })
-            {
-                writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Type, "hidden");
-                writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Name, UniqueID + f[0]);
-                writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Value, f[1] ?? "");
-                writer.RenderBeginTag(System.Web.UI.HtmlTextWriterTag.Input);
-                writer.RenderEndTag();
-            }
-        }
+        bool IsText { get { return Convert.ToString(DocumentFormat) == "Csv"; } }
+        protected override void RenderContents(System.Web.UI.HtmlTextWriter writer) { Office.DocumentManager.Render(writer, UniqueID, DocumentId, DocumentFormat, Content, IsText); }
         public void Open(string path) { Open(path, null, () => System.IO.File.ReadAllBytes(path)); }
         public event CallbackEventHandlerBase Callback;
         public void RaisePostBackEvent(string eventArgument) { Callback?.Invoke(this, new CallbackEventArgsBase(eventArgument)); }
@@ -103,24 +113,7 @@ namespace DevExpress.Web.ASPxRichEdit
             if (DocumentFormat == null && !string.IsNullOrEmpty(fmt)) DocumentFormat = fmt;
             Content = IsText ? System.Text.Encoding.UTF8.GetBytes(form[UniqueID + "$Text"] ?? "") : Convert.FromBase64String(form[UniqueID + "$B64"] ?? "");
         }
-        protected override void RenderContents(System.Web.UI.HtmlTextWriter writer)
-        {
-            foreach (var f in new[] { new[] { "$Id", DocumentId }, new[] { "$Fmt", Convert.ToString(DocumentFormat) }, new[] { "$B64", Content == null ? "" : Convert.ToBase64String(Content) } })
-            {
-                writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Type, "hidden");
-                writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Name, UniqueID + f[0]);
-                writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Value, f[1] ?? "");
-                writer.RenderBeginTag(System.Web.UI.HtmlTextWriterTag.Input);
-                writer.RenderEndTag();
-            }
-            if (!IsText) return;
-            writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Name, UniqueID + "$Text");
-            writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Rows, "20");
-            writer.AddAttribute(System.Web.UI.HtmlTextWriterAttribute.Cols, "100");
-            writer.RenderBeginTag(System.Web.UI.HtmlTextWriterTag.Textarea);
-            writer.WriteEncodedText(Content == null ? "" : System.Text.Encoding.UTF8.GetString(Content));
-            writer.RenderEndTag();
-        }
+        protected override void RenderContents(System.Web.UI.HtmlTextWriter writer) { Office.DocumentManager.Render(writer, UniqueID, DocumentId, DocumentFormat, Content, IsText); }
         bool IsText { get { string f = Convert.ToString(DocumentFormat); return f == "" || f == "PlainText" || f == "Html" || f == "Rtf"; } }
         public void Open(string path) { Open(path, null, () => System.IO.File.ReadAllBytes(path)); }
         public event CallbackEventHandlerBase Callback;

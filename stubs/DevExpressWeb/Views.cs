@@ -70,6 +70,21 @@ namespace DevExpress.Web
         public string KeyFieldName { get { return GridView.KeyFieldName; } set { GridView.KeyFieldName = value; } }
         public string TextFormatString { get; set; }
         public override void DataBind() { GridView.DataBind(); }
+        // its rows are kept across post-backs (the real lookup's grid keeps them in its rows cache) and the row posted is
+        // its grid's focused one
+        protected override object SaveViewState() { return new Pair(base.SaveViewState(), GridView.DataSource as DataTable); }
+        protected override void LoadViewState(object state)
+        {
+            var p = state as Pair; base.LoadViewState(p == null ? state : p.First);
+            if (p != null && p.Second is DataTable rows && GridView.DataSource == null) { GridView.DataSource = rows; GridView.DataBind(); }
+        }
+        public override bool LoadPostData(string postDataKey, System.Collections.Specialized.NameValueCollection postCollection)
+        {
+            bool changed = base.LoadPostData(postDataKey, postCollection);
+            for (int i = 0; i < GridView.VisibleRowCount; i++)
+                if (Convert.ToString(string.IsNullOrEmpty(KeyFieldName) ? (object)i : GridView.GetRowValues(i, KeyFieldName)) == Convert.ToString(Value)) GridView.FocusedRowIndex = i;
+            return changed;
+        }
         protected override void RenderContents(HtmlTextWriter writer)
         {
             var text = Columns.OfType<GridViewDataColumn>().FirstOrDefault();

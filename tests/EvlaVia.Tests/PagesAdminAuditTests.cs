@@ -21,7 +21,7 @@ namespace EvlaVia.Tests
             try
             {
                 // as the browser posts it: his ticked group and options, the boxes typed in
-                Post(page, form, "__EVENTARGUMENT", "SAVE", "txtUser", "ADMIN", "txtFullName", "Site Administrator", "txtEmail", "admin@example.org", "clbxGroups", "GR0001",
+                Post(page, form, "__EVENTARGUMENT", "SAVE", "cmbAuth", "0", "txtUser", "ADMIN", "txtFullName", "Site Administrator", "txtEmail", "admin@example.org", "clbxGroups", "GR0001",
                     "mnuUserOptions$ITC0$chkUserOptions1", "mnuUserOptions$ITC0$chkUserOptions1", "mnuUserOptions$ITC0$chkUserOptions2", "mnuUserOptions$ITC0$chkUserOptions2");
                 Assert.Equal("Site Administrator", Sql("SELECT FULLNAME FROM USERMASTER WHERE USERID = 'UR0001'"));
                 Assert.Equal("1", Sql("SELECT COUNT(*) FROM USERGROUP WHERE USERID = 'UR0001' AND GROUPID = 'GR0001'").ToString());

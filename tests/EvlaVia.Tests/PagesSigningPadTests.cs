@@ -23,7 +23,7 @@ namespace EvlaVia.Tests
 
         /// <summary>A certificate for the user as the Server Manager issues it (DVCERTS/openssl.exe), as CERTIFICATES keeps
         /// it: its .pfx under the password the signing opens it with.</summary>
-        void Certificate(string userid)
+        internal static void Certificate(System.Func<string, object> Sql, string userid, string crid = "CR00000941")
         {
             string dir = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.Guid.NewGuid().ToString("N")), root = System.AppDomain.CurrentDomain.BaseDirectory;
             while (!System.IO.File.Exists(System.IO.Path.Combine(root, "scripts", "website.sh"))) root = System.IO.Path.GetDirectoryName(root.TrimEnd('/'));
@@ -32,7 +32,7 @@ namespace EvlaVia.Tests
                 "pkcs12 -export -in eu.crt -inkey eu.key -name Administrator -password pass:ybD7mChlx423 -out eu.pfx" })
                 System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo("sh", "\"" + System.IO.Path.Combine(root, "014_ServerApplication", "src", "DVCERTS", "openssl.exe") + "\" " + args)
                     { WorkingDirectory = dir, UseShellExecute = false, RedirectStandardError = true }).WaitForExit();
-            Sql("INSERT INTO CERTIFICATES (CRID, USERID, CRTNO, PFXFILE, EXPIRY, COMMONNAME, STATUS) VALUES ('CR00000941', '" + userid + "', '1', 0x" +
+            Sql("INSERT INTO CERTIFICATES (CRID, USERID, CRTNO, PFXFILE, EXPIRY, COMMONNAME, STATUS) VALUES ('" + crid + "', '" + userid + "', '1', 0x" +
                 System.BitConverter.ToString(System.IO.File.ReadAllBytes(System.IO.Path.Combine(dir, "eu.pfx"))).Replace("-", "") + ", DATEADD(DAY, 2, GETDATE()), 'Administrator', 0)");
         }
 
@@ -56,7 +56,7 @@ namespace EvlaVia.Tests
             // opening the document is noted; "Finish" signs it with the drawn signature and the sender's certificate
             Assert.Equal("1", Call("SignRequest/WebForm1.aspx/AddSignReqEvent", "{\"tokenid\":\"" + token + "\",\"subtokenid\":\"" + sub + "\",\"fileid\":\"FL00000941\",\"device\":\"Mozilla\"}"));
             Assert.Equal("Viewed", Sql("SELECT ACTIVITY FROM SIGNREQUEST_HISTORY WHERE TOKENID = '" + token + "' AND FILEID = 'FL00000941'"));
-            Certificate("UR0001");
+            Certificate(Sql, "UR0001");
             // the signing takes the document's signatures off first: a PDF without a form has none, and nothing is logged
             string log = System.IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData), "Melranex", "DVClient_Log.log");
             long logged = System.IO.File.Exists(log) ? new System.IO.FileInfo(log).Length : 0;

@@ -1256,7 +1256,7 @@ namespace EvlaVia
                             for (int p = 0; p <= dtcopy.Rows.Count - 1; p++)
                             {
                                 indexval = dtcopy.Rows[p][0].ToString();
-                                if (dtprop.AsEnumerable().Where(n => n["PROPERTYVALUE"].ToString().ToUpperInvariant() == (indexval.Trim().ToUpperInvariant())).AsDataView().Count == 0)
+                                if (dtprop.AsEnumerable().Where(n => n["PROPERTYVALUE"].ToString().ToUpperInvariant() == (indexval.Trim().ToUpperInvariant())).Count() == 0)
                                 {
                                     DataRow drvals = dtprop.NewRow();
                                     drvals[0] = pid.Next();

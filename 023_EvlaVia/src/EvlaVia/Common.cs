@@ -23,8 +23,9 @@ namespace EvlaVia
     {
         public enum ConvertPDFModule { WorkflowListing }
 
-        /// <summary>The end users' certificate password of the signing certificates (a placeholder, as the code keeps keys).</summary>
-        public static string strEndUsrCertpwd = "REPLACE_WITH_CERTIFICATE_PASSWORD";
+        /// <summary>The password of the end users' signing certificates: the one the Server Manager issues them under
+        /// (frmAddDigCert's pkcs12 export), as the explorer's and the signer's signing open them (Main.13, DigitalSign_svc).</summary>
+        public static string strEndUsrCertpwd = "ybD7mChlx423";
 
         #region settings, messages, logging
         /// <summary>The connection string "ConnStr" of web.config (017 writes it), its password decrypted as written.</summary>
@@ -457,11 +458,12 @@ namespace EvlaVia
                 Execute(db, "INSERT INTO SIGNATURE_LOG (FILEID, USERID, SIGN_TIME, CERTIFY, REASON, CRID) VALUES (@p0, @p1, GETDATE(), @p2, @p3, @p4)", fileID, CurrentUserID, certify, reason, certificateID);
         }
 
-        /// <summary>Stores an edited document (its new content) as the file's content in the database.</summary>
+        /// <summary>Stores an edited document (the editor's Save or Check in): its content so far is kept as a version and
+        /// the new content becomes the file's (CHECKIN_FILEFOLDER), which ends the editor's check-out.</summary>
         public static void SaveDocumentToDB(string FileID, MemoryStream ms)
         {
             using (var db = Open())
-                Execute(db, "UPDATE CONTAINER SET DOCUMENT = @p0, FILESIZE = @p1, FILEMODIFIEDDATE = GETDATE() WHERE FILEID = @p2", ms.ToArray(), ms.Length, FileID);
+                Execute(db, "EXEC CHECKIN_FILEFOLDER @FFID = @p0, @FSIZE = @p1, @UID = @p2, @DOCUMENT = @p3", FileID, ms.Length, CurrentUserID, ms.ToArray());
         }
 
         public static byte[] GetBytesFromFile(string fullFilePath) { return File.ReadAllBytes(fullFilePath); }

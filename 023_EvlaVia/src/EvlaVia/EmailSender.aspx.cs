@@ -930,8 +930,8 @@ namespace EvlaVia
                 paramName.Add("EMAILRESENDTIME");
                 paramVal.Add(emailjobconfig.EmailResendTime);
                 dflag.Add(1);
-                dtypes.Add(SqlDbType.DateTime);
-                dSize.Add(7);
+                dtypes.Add(SqlDbType.NVarChar);
+                dSize.Add(30);
 
                 paramName.Add("EMAILAMPM");
                 paramVal.Add(emailjobconfig.TimeFormat);

@@ -581,7 +581,7 @@ namespace EvlaVia
                 rows = dtTask.Select("TASKID ='" + SqlEscape(strTaskId) + "'");
                 if (rows.Length != 0)
                 {
-                    rows[0].Delete();
+                    dtTask.Rows.Remove(rows[0]);
                 }
                 Session["TaskReminder"] = dtTask;
                 arlValues.Clear();

@@ -80,7 +80,7 @@ namespace EvlaVia
                         // AUTHENTICATION picks the check: when true the domain lookup decides,
                         // otherwise the stored password is compared. Row 0 is assumed to exist for
                         // the logged-in user.
-                        if ((bool)DT.Rows[0]["AUTHENTICATION"] == true)
+                        if (Convert.ToBoolean(DT.Rows[0]["AUTHENTICATION"]) == true)
                         {
                             // Only results 2 and 3 stop the flow; any other result counts as
                             // success and falls through to the mode handling.

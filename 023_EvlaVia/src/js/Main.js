@@ -14,12 +14,51 @@ function RefreshTreeFromProperty() { if (document.readyState == 'loading') docum
 // a grid row's hover image: the plain grid draws none
 function AddImage(row) { }
 function RemoveImage(row) { }
+// Alerts and reminders (issue 102): Main's page methods asked on load and then every 30 seconds (ShowPersonalTaskReminder
+// gives the reminders due in the minute it is asked). GetTaskIndicators gives the user's new alerts
+// ("EVENTID,title,content,1,EVENTTYPE,REFID"), each opened in turn in ASPxPopupControl1 (PopupAlert marks it shown);
+// PendingReminder (on load) and ShowPersonalTaskReminder the reminders due ("USERID,TASKID,TASKTITLE,DUEDATE,MEMBERID,
+// MEMBERNAME,TASKID,..."), each opened in turn in ASPxPopupControl3 (Task_Reminder, which closes it by CloseReminder).
+var alrQueue = { ASPxPopupControl1: [], ASPxPopupControl3: [] }, alrSeen = {};
+function alrShow(win) {
+  var w = window[win];
+  if (!w || w.GetVisible() || !alrQueue[win].length) return;
+  mnuOpen(alrQueue[win].shift(), win == 'ASPxPopupControl1' ? 'Alert' : 'Reminder', win);
+  w.GetMainElement().style.cssText += ';left:auto;top:auto;right:12px;bottom:12px;width:440px;height:' + (win == 'ASPxPopupControl1' ? 200 : 260) + 'px';
+}
+// an alert once; a reminder again only after its minute
+function alrAdd(win, key, url, ms) { if (alrSeen[key] > Date.now()) return; alrSeen[key] = Date.now() + ms; alrQueue[win].push(url); alrShow(win); }
+function alrReminders(r) {
+  var v = (r || '').split(','), q = encodeURIComponent;
+  for (var i = 1; i + 4 < v.length; i += 5) alrAdd('ASPxPopupControl3', v[i], 'Task_Reminder.aspx?TASKID=' + q(v[i]) + '&TASKTITLE=' + q(v[i + 1]) + '&DUEDATE=' + q(v[i + 2]) + '&MEMBERID=' + q(v[i + 3]) + '&MEMBERNAME=' + q(v[i + 4]), 120000);
+}
+function alrAsk(first) {
+  var q = encodeURIComponent;
+  mnuPage('GetTaskIndicators', {}).then(function (list) {
+    (list || []).forEach(function (a) { var v = a.split(','), ref = v.pop(), type = v.pop(); v.pop(); alrAdd('ASPxPopupControl1', 'E' + v[0], 'PopupAlert.aspx?EventId=' + q(v[0]) + '&TaskTitle=' + q(v[1]) + '&TaskContent=' + q(v.slice(2).join(',')) + '&TaskId=' + q(ref) + '&EventType=' + q(type), Infinity); });
+  });
+  if (first === true) mnuPage('PendingReminder', {}).then(alrReminders);
+  mnuPage('ShowPersonalTaskReminder', {}).then(alrReminders);
+}
+window.addEventListener('load', function () {
+  if (!window.ASPxPopupControl1 || !window.ASPxPopupControl3) return;
+  Object.keys(alrQueue).forEach(function (n) { var w = window[n], hide = w.Hide; w.Hide = function () { hide.call(w); alrShow(n); }; });   // the next one once it closes
+  alrAsk(true); setInterval(alrAsk, 30000);
+});
+function CloseReminder() { ASPxPopupControl3.Hide(); }
+function CloseAlert() { ASPxPopupControl1.Hide(); }
 // The preview panel (Main's cbpdf_Callback on cbViewer): a click on a document's row (which posts the row's selection)
 // asks, once the page is back, for its preview ("<id>||<name>||0"); a PDF it may show is named in hdnPDFFileData
 // ("id♠name♠..."), and GetFileData opens it in the PDF viewer's frame through ViewPdf and pdfblob.
 function GetFileData(id, name) {
   var f = field('pdfviewer1_ifrmPDFViewer'); f.style.width = '100%'; f.style.height = '600px';
   f.src = 'ViewPdf.aspx?file=' + encodeURIComponent('pdfblob.aspx?FID=' + id + '&FNAME=' + encodeURIComponent(name));
+}
+// the preview's Full screen (shown for a text or spreadsheet document): previewdoc shows the document previewed in a window
+// of the screen's size, MODE its height
+function ShowFullScreen() {
+  var a = (sessionStorage.getItem('asked') || '').split('||'), t = document.querySelector('[name^="xlsviewer1$"]') ? 'SpreadSheet' : 'RTF', q = encodeURIComponent;
+  window.open('previewdoc.aspx?MODE=' + screen.availHeight + '&DOCTYPE=' + t + '&FILEID=' + q(a[0]) + '&FILENAME=' + q(a[1] || ''), 'FullScreen', 'width=' + screen.availWidth + ',height=' + screen.availHeight);
 }
 document.addEventListener('click', function (e) {
   var row = e.target.closest ? e.target.closest('#GrdMain tr') : null, name = row && row.querySelector('td[data-field="NAME"]');

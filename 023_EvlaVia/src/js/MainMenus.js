@@ -73,6 +73,9 @@ function OnMainMenuItemClick(s, e) {
     case 'TIAuditTrail': mnuOpen('AuditTrail.aspx?FID=&Mode=1', 'Audit trail'); break;
     case 'TIWorkflows': mnuOpen('WFList.aspx', 'Workflows'); break;
     case 'TISiteURL': mnuOpen('DefaultSiteURL.aspx', 'Site address'); break;   // the address the links hand out (WEBHOST)
+    case 'TIEmailConfig': mnuOpen('EmailConfiguaration.aspx', 'E-mail settings', 'PopupEmailConfig'); break;
+    case 'TIProfileProperty': mnuOpen('ProfileProperty.aspx', 'Profiles and indexes'); break;   // its Add and Edit open AddProfile / AddProperties
+    case 'TICFindDuplicate': mnuOpen('FindDuplicates.aspx', 'Find duplicates'); break;   // shown with the analytics tools (ShowAnalyticsTool)
     case 'TIEforms': location.href = 'eForms/eFormHome.aspx'; break;
     case 'TITasks': location.href = 'TaskMain.aspx'; break;
     case 'Properties': if (mnuNeed(it.id)) mnuOpen('PropertyForm.aspx?FID=' + q(it.id), 'Properties'); break;
@@ -111,6 +114,20 @@ function OnMainMenuItemClick(s, e) {
       else if (n == 'TISUMMARYSR') mnuOpen('SignReqSummary.aspx?tokenid=' + q(tk), e.item.GetText(), 'GeneralWindowNoRefresh');
       else mnuOpen('rptShareHistory.aspx?LINK=' + (n == 'TISIGNCERT' ? 'SR' : lt) + '&TOKENID=' + q(tk), e.item.GetText());
       break;
+    // a document edited in the browser (EditDocument in GeneralWindowEditDocument): a type the editors take (CanEditInMelranex:
+    // RTF or SpreadSheet), the right to make its versions (CheckRightsEditInMelranex says why not), not open in the editor
+    case 'EditDocument':
+      var fl = mnuRowID(), nm = mnuCell('NAME');
+      if (mnuNeed(fl, 'a file')) mnuPage('CanEditInMelranex', { FileName: nm }).then(function (t) {
+        if (t != 'RTF' && t != 'SpreadSheet') return alert(nm + ' cannot be edited in the browser.');
+        mnuPage('CheckRightsEditInMelranex', { FileID: fl }).then(function (m) { return m || mnuPage('IsOpenInMelranex', { FileID: fl }); }).then(function (m) {
+          if (m == 'T') alert(nm + ' is already open for editing.'); else if (m != 'F') alert(m);
+          else mnuOpen('EditDocument.aspx?MODE=E&DOCTYPE=' + t + '&FILEID=' + q(fl) + '&FILENAME=' + q(nm), nm, 'GeneralWindowEditDocument');
+        });
+      });
+      break;
+    // the workflow reports (the toolbar's Reports, the workflow nodes' mnuReport): ShowReport with its name
+    case 'AReport1': case 'AReport2': case 'AReport3': case 'PReport1': case 'PReport2': case 'PReport3': mnuOpen('ShowReport.aspx?reportName=' + n, e.item.GetText(), 'ReportWindow'); break;
     case 'Clear Status': if (mnuNeed(it.id)) __doPostBack('', 'ClearStatus##' + it.id); break;
     // cut / copy: the rows marked (Ctrl+click) and the row right-clicked, with the tree's folder they are listed in; paste
     // into the folder right-clicked in the tree, or a folder's row: Main's grid callback moves or copies them there (its
