@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="true" Inherits="EvlaVia.EmailConfiguaration" %>
 <%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
-<%-- E-mail configuration (SERVERSETTINGS, category 0): the alerts tab ("btnApply", "chk...change" post-backs) and the mail server tab ("btnSaveSMTPclick" saves sender and SMTP account through UPDATESERVERSETTINGS; "btnTest_Click", "btnBroadcast_Click"). --%>
+<%-- E-mail configuration (SERVERSETTINGS, category 0): the alerts tab ("btnApply", "chk...change" post-backs) and the mail server tab ("btnSaveSMTPclick" saves sender and SMTP account through UPDATESERVERSETTINGS; Test opens the recipient window, whose Send posts "btnTest_Click"; Broadcast opens its window, whose Send posts "btnBroadcast_Click"). --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>E-mail configuration</title><link rel="stylesheet" href="css/site.css" />
@@ -31,7 +31,7 @@
   <dx:ASPxButton ID="btnApplyEmailAlert" runat="server" Text="Apply" AutoPostBack="false" ClientSideEvents-Click="function(){Post('btnApply');}" />
   <dx:ASPxRoundPanel ID="grpbroadcast" runat="server" HeaderText="Broadcast" />
   <dx:ASPxLabel ID="lblBroadcast" runat="server" Text="Send a message to every user" />
-  <dx:ASPxButton ID="btnBroadcast" runat="server" Text="Broadcast" AutoPostBack="false" ClientSideEvents-Click="function(){document.getElementById('BroadcastEmail').style.display='block';}" />
+  <dx:ASPxButton ID="btnBroadcast" runat="server" Text="Broadcast" AutoPostBack="false" ClientSideEvents-Click="function(){BroadcastEmail.Show();}" />
   </fieldset>
   <fieldset><legend>Mail server</legend>
   <dx:ContentControl ID="EmailSetupcc" runat="server" />
@@ -46,19 +46,19 @@
   <dx:ASPxLabel ID="lblEmail" runat="server" Text="User name" /> <dx:ASPxTextBox ID="txtSMTPUserName" runat="server" />
   <dx:ASPxLabel ID="lblpwd" runat="server" Text="Password" /> <dx:ASPxTextBox ID="txtSMTPPwd" runat="server" Password="true" OnInit="txtpass" />
   <dx:ASPxCheckBox ID="chkEnabledSSL" runat="server" Text="Use SSL" />
-  <dx:ASPxButton ID="btnTest" runat="server" Text="Test" AutoPostBack="false" ClientSideEvents-Click="function(){Post('btnTest_Click');}" />
+  <dx:ASPxButton ID="btnTest" runat="server" Text="Test" AutoPostBack="false" ClientSideEvents-Click="function(){RecepientAddress.Show();}" />
   <dx:ASPxButton ID="btnSaveSMTP" runat="server" Text="Apply" AutoPostBack="false" ClientSideEvents-Click="function(){Post('btnSaveSMTPclick');}" />
   </fieldset>
-  <dx:ASPxPopupControl ID="RecepientAddress" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl3" runat="server">
+  <dx:ASPxPopupControl ID="RecepientAddress" runat="server" HeaderText="Recipient"><dx:PopupControlContentControl ID="PopupControlContentControl3" runat="server">
     <dx:ASPxLabel ID="lbltest" runat="server" Text="Send a test message to" /> <dx:ASPxTextBox ID="txtEmail" runat="server" />
     <dx:ASPxButton ID="cmdSend" runat="server" Text="Send" AutoPostBack="false" ClientSideEvents-Click="function(){Post('btnTest_Click');}" />
-    <dx:ASPxButton ID="cmdCancel" runat="server" Text="Cancel" AutoPostBack="false" />
+    <dx:ASPxButton ID="cmdCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(){RecepientAddress.Hide();}" />
   </dx:PopupControlContentControl></dx:ASPxPopupControl>
-  <dx:ASPxPopupControl ID="BroadcastEmail" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl1" runat="server">
+  <dx:ASPxPopupControl ID="BroadcastEmail" runat="server" HeaderText="Broadcast e-mail"><dx:PopupControlContentControl ID="PopupControlContentControl1" runat="server">
     <dx:ASPxLabel ID="lblsubject" runat="server" Text="Subject" /> <dx:ASPxTextBox ID="txtSubject" runat="server" />
     <dx:ASPxLabel ID="lblMessage" runat="server" Text="Message" /> <dx:ASPxMemo ID="txtMsg" runat="server" />
     <dx:ASPxButton ID="btnsend" runat="server" Text="Send" AutoPostBack="false" ClientSideEvents-Click="function(){Post('btnBroadcast_Click');}" />
-    <dx:ASPxButton ID="cmdClose" runat="server" Text="Close" AutoPostBack="false" />
+    <dx:ASPxButton ID="cmdClose" runat="server" Text="Close" AutoPostBack="false" ClientSideEvents-Click="function(){BroadcastEmail.Hide();}" />
   </dx:PopupControlContentControl></dx:ASPxPopupControl>
   <dx:ASPxPopupControl ID="GeneralWindowNoRefresh" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl2" runat="server" /></dx:ASPxPopupControl>
   <dx:ASPxPopupControl ID="WinMessage" runat="server"><dx:PopupControlContentControl ID="PopupControlContentControl9" runat="server" /></dx:ASPxPopupControl>

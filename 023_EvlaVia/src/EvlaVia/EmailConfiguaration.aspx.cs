@@ -740,8 +740,9 @@ namespace EvlaVia
         string err;
 
         /// <summary>
-        /// Builds the test message body and reports a result based on err. An empty err shows the
-        /// success message; anything else is appended to the failure message.
+        /// Sends the test message to the address typed in the recipient window, with the saved SMTP
+        /// settings. An empty err shows the success message; anything else is appended to the
+        /// failure message.
         /// </summary>
         protected void btnTest_Click()
         {
@@ -750,6 +751,7 @@ namespace EvlaVia
                 emailBody = "<table width=100% cellspacing=0 border=0 align=Left style=\"font-family: verdana; font-size: 90%;color: black\">";
                 emailBody = emailBody + "<tr><td align=left>";
                 emailBody = emailBody + string.Format(Resources.Resource.frmServer_Email_body);
+                err = DVSendEmail.clsSendEmail.SendEmail(txtEmail.Text.Trim(), "", "", GalbeRio.SMTPSettings.SenderEmail, Resources.Resource.frmServer_Email_Subject, emailBody, null, GalbeRio.SMTPSettings.SMTPHost, GalbeRio.SMTPSettings.PortNo, GalbeRio.SMTPSettings.UserName, GalbeRio.SMTPSettings.Pwd, GalbeRio.SMTPSettings.EnabledSSL, GalbeRio.SMTPSettings.SenderName);
 
                 if (err == "")
                 {
@@ -789,6 +791,7 @@ namespace EvlaVia
                     }
                     else
                     {
+                        err = DVSendEmail.clsSendEmail.SendEmail(GetUserEmailIDs(), "", "", GalbeRio.SMTPSettings.SenderEmail, txtSubject.Text.Trim(), txtMsg.Text.Trim(), null, GalbeRio.SMTPSettings.SMTPHost, GalbeRio.SMTPSettings.PortNo, GalbeRio.SMTPSettings.UserName, GalbeRio.SMTPSettings.Pwd, GalbeRio.SMTPSettings.EnabledSSL, GalbeRio.SMTPSettings.SenderName);
                         if (err == "")
                         {
                             System.Web.UI.ScriptManager.RegisterClientScriptBlock(Page, Page.GetType(), "", string.Format("alert(\"" + Resources.messages.EA13 + "\\n{0}\");", ""), true);
