@@ -65,7 +65,8 @@ namespace EvlaVia.Tests
                 string form = Get("EmailConfiguaration.aspx");
                 Assert.Contains("The e-mail has been sent.", Post("EmailConfiguaration.aspx", form, "__EVENTARGUMENT", "btnBroadcast_Click", "txtSubject", "Closed Friday", "txtMsg", "The office is closed on Friday."));
                 string mail = Assert.Single(Received());
-                Assert.Contains("To: admin@corp.example, mailer@corp.example", mail);
+                Assert.Contains("admin@corp.example", mail);   // one mail to all of them (other tests' users with addresses too)
+                Assert.Contains("mailer@corp.example", mail);
                 Assert.Contains("Subject: Closed Friday", mail);
                 Assert.Contains("The office is closed on Friday.", mail);
             }
