@@ -15,7 +15,7 @@
   <p><dx:ASPxLabel ID="ASPxLabel2" runat="server" Text="E-mail" /> <dx:ASPxTextBox ID="txtEmail" runat="server" /></p>
   <p><dx:ASPxLabel ID="ASPxLabel3" runat="server" Text="Company" /> <dx:ASPxComboBox ID="cmbCompany" runat="server" DropDownStyle="DropDown" /></p>
   <p><dx:ASPxLabel ID="ASPxLabel4" runat="server" Text="Visible to" /> <dx:ASPxRadioButtonList ID="rgdVisibility" runat="server"><Items>
-    <dx:ListEditItem Text="Only me" Value="0" /><dx:ListEditItem Text="Everyone" Value="1" />
+    <dx:ListEditItem Text="Everyone" Value="0" /><dx:ListEditItem Text="Only me" Value="1" />
   </Items></dx:ASPxRadioButtonList></p>
   <dx:ASPxButton ID="btnSave" runat="server" Text="Save" AutoPostBack="false" ClientSideEvents-Click="function(){__doPostBack('','SAVE_EMAIL');}" />
   <dx:ASPxButton ID="btnCancel" runat="server" Text="Cancel" AutoPostBack="false" ClientSideEvents-Click="function(){window.close();}" />
