@@ -29,7 +29,8 @@
   <asp:HiddenField ID="hdnWFGridfilter" runat="server" />
   <dx:ASPxLoadingPanel ID="lpProcess" runat="server" />
   <dx:ASPxGlobalEvents ID="ASPxGlobalEvents1" runat="server" />
-  <dx:ASPxCallback ID="callbackMain" runat="server" OnCallback="callbackMain_Callback" />
+  <%-- its "LOGOUT" answered (LOGOUTSUCCESS): logout.aspx ends the session and opens the login page --%>
+  <dx:ASPxCallback ID="callbackMain" runat="server" OnCallback="callbackMain_Callback" ClientSideEvents-CallbackComplete="function(s, e) { if (e.result == 'LOGOUTSUCCESS') location.href = 'logout.aspx'; }" />
   <asp:HiddenField ID="hdn_Openvlt_Mode" runat="server" />
   <dx:ASPxHiddenField ID="xlsSize" runat="server" />
   <dx:ASPxSplitter ID="ASPxSplitter1" runat="server"><Panes><dx:SplitterPane Name="Tree" /><dx:SplitterPane Name="Content"><Panes><dx:SplitterPane Name="Explorer"><Panes><dx:SplitterPane Name="Grid" /><dx:SplitterPane Name="DocViewer" /><dx:SplitterPane Name="Profile" /></Panes></dx:SplitterPane></Panes></dx:SplitterPane></Panes></dx:ASPxSplitter>
@@ -93,9 +94,9 @@
   <dx:ASPxCallbackPanel ID="cbViewer" runat="server" OnCallback="cbpdf_Callback" />
   <dx:ASPxLabel ID="ASPxLabel1" runat="server" />
   <dx:ASPxButton ID="btnFullScreen" runat="server" Text="Full screen" AutoPostBack="false" ClientSideEvents-Click="function(s, e) { ShowFullScreen(); }" />
-  <dx:ASPxButton ID="btnPreviewPDF" runat="server" Text="Preview as PDF" />
-  <dx:ASPxButton ID="btnDownload" runat="server" Text="Download" />
-  <dx:ASPxButton ID="btnCloseViewer" runat="server" Text="Close" />
+  <dx:ASPxButton ID="btnPreviewPDF" runat="server" Text="Preview as PDF" AutoPostBack="false" ClientSideEvents-Click="function(s, e) { PreviewAsPDF(); }" />
+  <dx:ASPxButton ID="btnDownload" runat="server" Text="Download" AutoPostBack="false" ClientSideEvents-Click="function(s, e) { DownloadPreviewed(); }" />
+  <dx:ASPxButton ID="btnCloseViewer" runat="server" Text="Close" AutoPostBack="false" ClientSideEvents-Click="function(s, e) { CloseViewer(); }" />
   <div id="divnoprev" runat="server"></div>
   <asp:Localize ID="Localize2" runat="server" />
   <div id="divmaxpdflimit" runat="server"></div>
@@ -114,6 +115,7 @@
   <asp:UpdatePanel ID="UpFooter" runat="server" UpdateMode="Conditional" OnUnload="UpFooter_Unload"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxLabel ID="stbarLic" runat="server" />
   <dx:ASPxLabel ID="stbarUser" runat="server" />
+  <a href="#" id="lnkLogout" onclick="callbackMain.PerformCallback('LOGOUT'); return false;">Log out</a>
   <dx:ASPxCallbackPanel ID="cbPnlMenu" runat="server" />
   <dx:ASPxPopupMenu ID="ContextMenuMainGrid" runat="server" ClientSideEvents-ItemClick="OnMainMenuItemClick"><Items><dx:MenuItem Name="Properties" Text="Properties" /><dx:MenuItem Name="Profile" Text="Profile" /><dx:MenuItem Name="Rename" Text="Rename" /><dx:MenuItem Name="Cut" Text="Cut" /><dx:MenuItem Name="Copy" Text="Copy" /><dx:MenuItem Name="Paste" Text="Paste" /><dx:MenuItem Name="Security" Text="Security" /><dx:MenuItem Name="Relation" Text="Relations" /><dx:MenuItem Name="Ownership" Text="Ownership" /><dx:MenuItem Name="ChangeOwner" Text="Change owner" /><dx:MenuItem Name="CheckOut" Text="Check out" /><dx:MenuItem Name="UndoCheckOut" Text="Undo Checkout" /><dx:MenuItem Name="EditDocument" Text="Edit" /><dx:MenuItem Name="NewVersion" Text="New version" /><dx:MenuItem Name="Versions" Text="Versions" /><dx:MenuItem Name="Notes" Text="Notes" /><dx:MenuItem Name="Task" Text="Task" /><dx:MenuItem Name="Workflow" Text="Workflow" /><dx:MenuItem Name="QuickEmail" Text="E-mail" /><dx:MenuItem Name="AddToFavourites" Text="Add to favourites" /><dx:MenuItem Name="RemoveFromFavourites" Text="Remove from favourites" /><dx:MenuItem Name="TINEWSL" Text="Share link" /><dx:MenuItem Name="PublicLink" Text="Public link" /><dx:MenuItem Name="TINEWSR" Text="Signature request" /><dx:MenuItem Name="TIDownload" Text="Download" /><dx:MenuItem Name="TIDelete" Text="Delete" /><dx:MenuItem Name="DocumentStatus" Text="Status"><Items><dx:MenuItem Name="Clear Status" Text="Clear Status" /></Items></dx:MenuItem><dx:MenuItem Name="EmailTemplate" Text="Email template" /></Items></dx:ASPxPopupMenu>
   <dx:ASPxPopupMenu ID="ContextMenuWFGrid" runat="server" ClientSideEvents-ItemClick="function(s, e) { ContextMenuWFGrid_ItemClick(e.item.name, e.item.parent); }"><Items><dx:MenuItem Name="Next Action" Text="Next action" /><dx:MenuItem Name="DELEGATE" Text="Delegate" /><dx:MenuItem Name="WFDocsList" Text="Documents" /><dx:MenuItem Name="Workflow History" Text="History" /><dx:MenuItem Name="Cancel Workflow" Text="Cancel workflow" /><dx:MenuItem Name="TAKEOWNERSHIP" Text="Take ownership" /><dx:MenuItem Name="Priority" Text="Priority" /></Items></dx:ASPxPopupMenu>

@@ -263,6 +263,8 @@ namespace EvlaVia
             base.OnInit(e);
             try
             {
+                // A visitor whose session has ended (Log out, idle, the explorer's tab closed) goes to the login page.
+                Common.CheckUserLoginMain();
                 // The check runs in OnInit, before Load and control events, so a user bound for
                 // the external page never gets the main screen built or its postback handled. The
                 // "as string" cast turns a missing or non-string session value into null, which

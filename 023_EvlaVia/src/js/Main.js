@@ -60,6 +60,19 @@ function ShowFullScreen() {
   var a = (sessionStorage.getItem('asked') || '').split('||'), t = document.querySelector('[name^="xlsviewer1$"]') ? 'SpreadSheet' : 'RTF', q = encodeURIComponent;
   window.open('previewdoc.aspx?MODE=' + screen.availHeight + '&DOCTYPE=' + t + '&FILEID=' + q(a[0]) + '&FILENAME=' + q(a[1] || ''), 'FullScreen', 'width=' + screen.availWidth + ',height=' + screen.availHeight);
 }
+// the viewer's buttons: Preview as PDF (Main's OpenPDFFile answers a PDF's address, NORIGHTS, or nothing for another
+// document, which pdfblobconverted sends converted, as an attachment: it is shown from the browser's copy) opens the PDF
+// as the viewer does (ViewPdf); Download downloads the document shown, as the row menu's Download; Close hides the viewer
+// (its callback with "show" false)
+function PreviewAsPDF() {
+  var a = (sessionStorage.getItem('asked') || '').split('||'), q = encodeURIComponent;
+  mnuPage('OpenPDFFile', {}).then(function (r) {
+    if (r == 'NORIGHTS') return alert('You have no rights to read this document.');
+    return r || fetch('pdfblobconverted.aspx?FID=' + q(a[0]) + '&FNAME=' + q(a[1] || '')).then(function (x) { return x.blob(); }).then(URL.createObjectURL);
+  }).then(function (u) { if (u) mnuOpen('ViewPdf.aspx?file=' + q(u), 'Preview as PDF'); });
+}
+function DownloadPreviewed() { var id = (sessionStorage.getItem('asked') || '').split('||')[0]; if (id) window.open('DownloadFile.aspx?FLID=' + encodeURIComponent(id) + '&EVENT=3', '_blank'); }
+function CloseViewer() { sessionStorage.removeItem('asked'); __doPostBack('cbViewer', 'RESIZERIGHTPANEL##' + (parseInt(field('hdndocviewerwidth').value) || 0) + '##false'); }
 document.addEventListener('click', function (e) {
   var row = e.target.closest ? e.target.closest('#GrdMain tr') : null, name = row && row.querySelector('td[data-field="NAME"]');
   var cell = row && row.querySelector('td[data-field="ID"]'), id = cell ? cell.textContent : '';
@@ -115,4 +128,22 @@ window.addEventListener('load', function () {
   var at = JSON.parse(sessionStorage.getItem('wfGridMenuAt') || 'null'), row = at && document.querySelector('#GrdWrkFlowMaster tr[data-key="' + at.key + '"]');
   sessionStorage.removeItem('wfGridMenuAt'); sessionStorage.setItem('wfGridMenuFor', row ? at.key : '');
   if (row) row.querySelector('td').dispatchEvent(new MouseEvent('contextmenu', { bubbles: true, clientX: at.x, clientY: at.y }));
+});
+// Log out when the browser is idle (Options; hdnMainIdleTime, in minutes, 0: never): a use of the explorer or of a page in
+// its windows' frames starts the count again; at its end Main's killSession ends the session and the login page opens
+var mainUsed = Date.now(), mainUses = ['mousemove', 'mousedown', 'keydown', 'wheel', 'touchstart'];
+function mainUse() { mainUsed = Date.now(); }
+mainUses.forEach(function (n) { document.addEventListener(n, mainUse, true); });
+document.addEventListener('load', function (x) { try { var d = x.target.contentDocument; if (d) mainUses.forEach(function (n) { d.addEventListener(n, mainUse, true); }); } catch (e) { } }, true);
+window.addEventListener('load', function () {
+  var idle = parseInt(field('hdnMainIdleTime').value) * 60000;
+  if (idle > 0) var t = setInterval(function () { if (Date.now() - mainUsed >= idle) { clearInterval(t); mnuPage('killSession', {}).then(function () { location.href = 'Default.aspx'; }); } }, 5000);
+});
+// Closing the explorer's tab or window ends the session (Main's Logout_TabClose). The explorer's own post-backs and
+// navigations (also those its windows start) raise the browser's navigate event first, which a closed tab does not (one
+// that left the page here, such as a download, counts for a minute); the windows it opens keep the session.
+var mainLeft = 0;
+if (window.navigation) navigation.addEventListener('navigate', function (e) { if (!e.hashChange) mainLeft = Date.now(); });
+window.addEventListener('pagehide', function () {
+  if (window.navigation && Date.now() - mainLeft > 60000) fetch('Main.aspx/Logout_TabClose', { method: 'POST', keepalive: true, headers: { 'Content-Type': 'application/json; charset=utf-8' }, body: '{}' });
 });
