@@ -643,9 +643,9 @@ Public Class frmAddDigCert
                     ' or the stored bundle cannot be opened with the stored password. Quotes are
                     ' removed from the friendly name because the name is itself quoted on the
                     ' command line.
-                    P.StartInfo.Arguments = "pkcs12 -export -in """ & Application.StartupPath & "\DVCERTS\eu.crt" & """ -inkey """ & Application.StartupPath & "\DVCERTS\eu.key" & """ -name """ & txtIssuedto.Text.Trim.Replace("""", "") & """" & " -password pass:ybD7mChlx423" & " -CAfile """ & Application.StartupPath & "\DVCERTS\AllCert.crt" & """ -out """ & Application.StartupPath & "\DVCERTS\eu.pfx " & """"
+                    P.StartInfo.Arguments = "pkcs12 -export -in """ & Application.StartupPath & "\DVCERTS\eu.crt" & """ -inkey """ & Application.StartupPath & "\DVCERTS\eu.key" & """ -name """ & txtIssuedto.Text.Trim.Replace("""", "") & """" & " -password pass:PFX_PASSWORD" & " -CAfile """ & Application.StartupPath & "\DVCERTS\AllCert.crt" & """ -out """ & Application.StartupPath & "\DVCERTS\eu.pfx " & """"
                 Else
-                    P.StartInfo.Arguments = "pkcs12 -export -in """ & Application.StartupPath & "\DVCERTS\" & icntr & "\eu.crt" & """ -inkey """ & Application.StartupPath & "\DVCERTS\" & icntr & "\eu.key" & """ -name """ & txtIssuedto.Text.Trim.Replace("""", "") & """" & " -password pass:ybD7mChlx423" & " -CAfile """ & Application.StartupPath & "\DVCERTS\AllCert.crt" & """ -out """ & Application.StartupPath & "\DVCERTS\" & icntr & "\eu.pfx " & """"
+                    P.StartInfo.Arguments = "pkcs12 -export -in """ & Application.StartupPath & "\DVCERTS\" & icntr & "\eu.crt" & """ -inkey """ & Application.StartupPath & "\DVCERTS\" & icntr & "\eu.key" & """ -name """ & txtIssuedto.Text.Trim.Replace("""", "") & """" & " -password pass:PFX_PASSWORD" & " -CAfile """ & Application.StartupPath & "\DVCERTS\AllCert.crt" & """ -out """ & Application.StartupPath & "\DVCERTS\" & icntr & "\eu.pfx " & """"
                 End If
 
                 P.StartInfo.UseShellExecute = False
@@ -826,7 +826,7 @@ Public Class frmAddDigCert
             arrflddatasize.Add(jpegDataPfx.Length)
 
             arrfldnames.Add("PSWD")
-            arrfldvalues.Add("ybD7mChlx423")
+            arrfldvalues.Add("PFX_PASSWORD")
             arrfldset.Add(1)
             arrflddatatype.Add(SqlDbType.NVarChar)
             arrflddatasize.Add(12)

@@ -29,7 +29,7 @@ namespace EvlaVia.Tests
             while (!System.IO.File.Exists(System.IO.Path.Combine(root, "scripts", "website.sh"))) root = System.IO.Path.GetDirectoryName(root.TrimEnd('/'));
             System.IO.Directory.CreateDirectory(dir);
             foreach (string args in new[] { "req -x509 -newkey rsa:2048 -nodes -days 2 -subj /CN=Administrator -keyout eu.key -out eu.crt",
-                "pkcs12 -export -in eu.crt -inkey eu.key -name Administrator -password pass:ybD7mChlx423 -out eu.pfx" })
+                "pkcs12 -export -in eu.crt -inkey eu.key -name Administrator -password pass:PFX_PASSWORD -out eu.pfx" })
                 System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo("sh", "\"" + System.IO.Path.Combine(root, "014_ServerApplication", "src", "DVCERTS", "openssl.exe") + "\" " + args)
                     { WorkingDirectory = dir, UseShellExecute = false, RedirectStandardError = true }).WaitForExit();
             Sql("INSERT INTO CERTIFICATES (CRID, USERID, CRTNO, PFXFILE, EXPIRY, COMMONNAME, STATUS) VALUES ('" + crid + "', '" + userid + "', '1', 0x" +

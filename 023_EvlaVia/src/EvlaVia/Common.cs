@@ -25,7 +25,7 @@ namespace EvlaVia
 
         /// <summary>The password of the end users' signing certificates: the one the Server Manager issues them under
         /// (frmAddDigCert's pkcs12 export), as the explorer's and the signer's signing open them (Main.13, DigitalSign_svc).</summary>
-        public static string strEndUsrCertpwd = "ybD7mChlx423";
+        public static string strEndUsrCertpwd = "PFX_PASSWORD";
 
         #region settings, messages, logging
         /// <summary>The connection string "ConnStr" of web.config (017 writes it), its password decrypted as written.</summary>

@@ -34,7 +34,7 @@ namespace EvlaVia
 
         public static void sign_document(Signature_Data[] arrobjSign)
         {
-           string password="ybD7mChlx423";
+           string password="PFX_PASSWORD";
             try
             {
                 clsSQLDBOperation objDB = new clsSQLDBOperation(Common.GetConnStr());

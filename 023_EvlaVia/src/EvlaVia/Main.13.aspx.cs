@@ -29,7 +29,7 @@ namespace EvlaVia
         {
            
              string LOC = "";
-            string f = "ybD7mChlx423";
+            string f = "PFX_PASSWORD";
             string UID = user;
             string FULLNAME = "";
             DBOperation.clsSQLDBOperation SQLDatabase = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
