@@ -14,6 +14,7 @@
 <head runat="server"><title>Explorer</title><link rel="stylesheet" href="css/site.css" /><script src="js/Main.js"></script></head>
 <body>
 <script src="js/MainMenus.js"></script>
+<script>var mnuNoRight = '<%= HttpUtility.JavaScriptStringEncode(EvlaVia.Common.GetMessage("A49")) %>';</script>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" EnablePageMethods="true" />
   <asp:HiddenField ID="HdnImportToFolderID" runat="server" />

@@ -20,14 +20,23 @@
     parent._GeneralWindowWFDesigner.SetContentUrl('Workflow_Designer.aspx?MODE=' + mode + (id ? '&WFID=' + encodeURIComponent(id) : ''));
     parent._GeneralWindowWFDesigner.Show();
   }
+  // Delete asks Main's CheckWFreference first: its SW29 (running instances, or another workflow starts it) refuses, its
+  // SW26 is the confirm
+  function DeleteWorkflow() {
+    var i = GrdMain.GetFocusedRowIndex();
+    if (i < 0) return;
+    fetch('Main.aspx/CheckWFreference', { method: 'POST', headers: { 'Content-Type': 'application/json; charset=utf-8' }, body: JSON.stringify({ WFID: GrdMain.GetRowKey(i) }) })
+      .then(function (r) { return r.json(); }).then(function (r) { if (r.d.indexOf(wfInUse) == 0) alert(r.d); else if (r.d && confirm(r.d)) callbackMain.PerformCallback('DeleteWF'); });
+  }
   function CloseWorkflowPage(r) { _GeneralWindowWFList.Hide(); if (r != 'F') __doPostBack('', 'REFRESHGRID'); }
 </script></head>
 <body>
+<script type="text/javascript">var wfInUse = '<%= HttpUtility.JavaScriptStringEncode(EvlaVia.Common.GetMessage("SW29").Split('{')[0]) %>';</script>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" />
   <dx:ASPxMenu ID="mnuNewWF" runat="server" ClientSideEvents-ItemClick="function(s,e){ if (e.item.name == 'TINEWDESIGNER') OpenDesigner('N'); else OpenWorkflow('N'); }"><Items><dx:MenuItem Name="TINEWDESIGNER" Text="New (designer)" /><dx:MenuItem Name="TINEWMANUAL" Text="New" /></Items></dx:ASPxMenu>
   <dx:ASPxMenu ID="mnuEditWF" runat="server" ClientSideEvents-ItemClick="function(s,e){ OpenWorkflow('E'); }"><Items><dx:MenuItem Name="EditWF" Text="Edit" /></Items></dx:ASPxMenu>
-  <dx:ASPxMenu ID="mnuDeleteWF" runat="server" ClientSideEvents-ItemClick="function(s,e){ if (GrdMain.GetFocusedRowIndex() >= 0 &amp;&amp; confirm('Delete the workflow?')) callbackMain.PerformCallback('DeleteWF'); }"><Items><dx:MenuItem Name="TIDelete" Text="Delete" /></Items></dx:ASPxMenu>
+  <dx:ASPxMenu ID="mnuDeleteWF" runat="server" ClientSideEvents-ItemClick="function(s,e){ DeleteWorkflow(); }"><Items><dx:MenuItem Name="TIDelete" Text="Delete" /></Items></dx:ASPxMenu>
   <dx:ASPxMenu ID="mnuCrCopy" runat="server" ClientSideEvents-ItemClick="function(s,e){ if (GrdMain.GetFocusedRowIndex() >= 0) callbackMain.PerformCallback('CreateCopy'); }"><Items><dx:MenuItem Name="TICrCopy" Text="Create copy" /></Items></dx:ASPxMenu>
   <dx:ASPxMenu ID="mnuClose" runat="server" ClientSideEvents-ItemClick="function(s,e){ parent.HideGeneralWindow(); }"><Items><dx:MenuItem Name="Close" Text="Close" /></Items></dx:ASPxMenu>
   <dx:ASPxCallbackPanel ID="callbackMain" runat="server" ClientInstanceName="callbackMain" OnCallback="callbackMain_Callback">

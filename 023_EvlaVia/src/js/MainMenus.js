@@ -47,6 +47,9 @@ document.addEventListener('click', function (x) {
   var ids = mnuMarked(), i = ids.indexOf(c.textContent); if (i < 0) ids.push(c.textContent); else ids.splice(i, 1); mnuMark(ids);
 }, true);
 document.addEventListener('DOMContentLoaded', function () { var s = document.createElement('style'); s.textContent = '#GrdMain tr.mnuMarked td { background: #cfe0f5; }'; document.head.appendChild(s); mnuMark(mnuMarked()); });
+// the actions whose pages and post-backs ask no right (delete one item, import, change owner, ownership): the right they
+// need asked first (Main's CheckFileFolderRights), else the code's message (A49, mnuNoRight from Main.aspx)
+function mnuRight(id, right, go) { mnuPage('CheckFileFolderRights', { FFID: id, FR: right }).then(function (r) { if (r == 'T') go(); else alert(window.mnuNoRight); }); }
 function mnuNeed(id, what) { if (!id) alert('Select ' + (what || 'a folder or file') + ' first.'); return !!id; }
 
 // ToolbarMain (ClientSideEvents ItemClick), ContextMenuMainGrid (a grid row) and ContextMenuEmptyGrid (the tree's folder)
@@ -60,11 +63,11 @@ function OnMainMenuItemClick(s, e) {
     case 'TINewCabinet': mnuOpen('NewCabinet.aspx', 'New cabinet'); break;
     case 'TINewFolder': if (mnuNeed(fd, 'a cabinet or folder')) mnuOpen('NewFolder.aspx?PID=' + q(fd), 'New folder'); break;
     case 'TINewRecord': if (mnuNeed(fd, 'a folder')) mnuOpen('RTNNewRecord.aspx?FDID=' + q(fd) + '&CallFromRecord=1', 'New record'); break;
-    case 'TIImport': case 'TIImportFile': if (mnuNeed(fd, 'a folder')) mnuOpen('ImportFileEx.aspx?FDID=' + q(fd), 'Import'); break;
+    case 'TIImport': case 'TIImportFile': if (mnuNeed(fd, 'a folder')) mnuRight(fd, 'NEWFILE', function () { mnuOpen('ImportFileEx.aspx?FDID=' + q(fd), 'Import'); }); break;
     case 'TIUploadFile': if (mnuNeed(fd, 'a folder')) mnuOpen('UploadFile.aspx?FolderID=' + q(fd), 'Upload'); break;
     case 'TIScan': if (mnuNeed(fd, 'a folder')) mnuOpen('SylaLin.aspx?FDID=' + q(fd), 'Scanned files'); break;
     case 'TIDownload': if (mnuNeed(mnuRowID(), 'a file')) window.open('DownloadFile.aspx?FLID=' + q(mnuRowID()) + '&EVENT=3', '_blank'); break;
-    case 'TIDelete': if (mnuNeed(it.id) && confirm('Delete ' + it.name + '?')) __doPostBack('', 'DeleteFileFolderList##' + it.id + '##' + it.grid); break;
+    case 'TIDelete': if (mnuNeed(it.id)) mnuRight(it.id, 'OVERWRITEANDDELETE', function () { if (confirm('Delete ' + it.name + '?')) __doPostBack('', 'DeleteFileFolderList##' + it.id + '##' + it.grid); }); break;
     case 'TIRecycleBin': mnuOpen('RecycleBin.aspx', 'Recycle bin'); break;
     case 'TIEmailSender': mnuOpen('EmailSenderJobList.aspx', 'Email sender'); break;
     case 'TIUsersGroups': mnuOpen('Users_Groups.aspx', 'Users and groups'); break;
@@ -83,8 +86,8 @@ function OnMainMenuItemClick(s, e) {
     case 'Rename': if (mnuNeed(it.id)) mnuOpen('Rename.aspx?FID=' + q(it.id + '*' + it.grid + '*' + it.name), 'Rename'); break;
     case 'Security': if (mnuNeed(it.id)) mnuOpen('AddSecurity.aspx?MODE=N&FFID=' + q(it.id), 'Security'); break;
     case 'Relation': if (mnuNeed(it.id, 'a file')) mnuOpen('RelationForm.aspx?FID=' + q(it.id), 'Relations'); break;
-    case 'Ownership': if (mnuNeed(it.id)) mnuOpen('Ownership.aspx?FFID=' + q(it.id) + '&OWNERSHIPID=', 'Ownership'); break;
-    case 'ChangeOwner': if (mnuNeed(it.id)) mnuOpen('ChangeOwner.aspx?FFID=' + q(it.id) + '&OWNERID=' + q(mnuValue(it.id, 7)), 'Change owner'); break;
+    case 'Ownership': if (mnuNeed(it.id)) mnuRight(it.id, 'CHANGEOWNER', function () { mnuOpen('Ownership.aspx?FFID=' + q(it.id) + '&OWNERSHIPID=', 'Ownership'); }); break;
+    case 'ChangeOwner': if (mnuNeed(it.id)) mnuRight(it.id, 'CHANGEOWNER', function () { mnuOpen('ChangeOwner.aspx?FFID=' + q(it.id) + '&OWNERID=' + q(mnuValue(it.id, 7)), 'Change owner'); }); break;
     case 'NewVersion': if (mnuNeed(mnuRowID(), 'a file')) mnuOpen('ImportNewVersion.aspx?FID=' + q(mnuRowID()) + '&FName=' + q(mnuCell('NAME')), 'New version'); break;
     // check out / undo check-out: Main's page methods, then the grid again (its lock icon)
     case 'CheckOut': case 'UndoCheckOut': if (mnuNeed(mnuRowID(), 'a file')) mnuPage(n == 'CheckOut' ? 'CheckOutFile' : 'UndoCheckOutFile', { FileID: mnuRowID(), FileName: mnuCell('NAME') }).then(function (r) { if (r != 'SUCCESS') alert(r); RefreshGrid(); }); break;
