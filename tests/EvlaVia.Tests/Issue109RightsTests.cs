@@ -7,8 +7,8 @@ using Xunit;
 namespace EvlaVia.Tests
 {
     /// <summary>Issue 109, 2: the explorer's menu asks Main's CheckFileFolderRights before a delete or a change of owner
-    /// (their post-back and pages ask none): BRENNA, with list, preview and read on "Locked", is refused there with the
-    /// code's message, and deletes in "Open", where she has every right.</summary>
+    /// (their post-back and pages ask none): BRENNA (here BRENNA109, as Issue102AlertsTests has a BRENNA), with list,
+    /// preview and read on "Locked", is refused there with the code's message, and deletes in "Open" (every right).</summary>
     [Collection("site")]
     public class Issue109RightsTests : SitePage
     {
@@ -16,7 +16,7 @@ namespace EvlaVia.Tests
         {
             if (Sql("SELECT COUNT(*) FROM USERMASTER WHERE USERID = 'UR0109'").ToString() == "0")
                 foreach (string sql in new[] {
-                    "INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR0109', 'BRENNA', PASSWARD, 'N', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'",
+                    "INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR0109', 'BRENNA109', PASSWARD, 'N', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'",
                     "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG, SECURITYID) VALUES ('FD00001091', 'Locked', '0', GETDATE(), GETDATE(), 'UR0001', 1, 1, 'N', 'SE00001091'), ('FD00001092', 'Open', '0', GETDATE(), GETDATE(), 'UR0001', 1, 1, 'N', 'SE00001092')",
                     "INSERT INTO SECURITYTEMPLATE (SECURITYID, USERID, URIGHTS) VALUES ('SE00001091', 'UR0109', 'YYYNNNNNNNNN'), ('SE00001092', 'UR0109', 'YYYYYYYYYYYY')",
                     "INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG, SECURITYID, DOCUMENTTYPE) VALUES ('FL00001091', 'locked.txt', '', 'FD00001091', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x68656C6C6F, 'N', 'SE00001091', '0'), ('FL00001092', 'open.txt', '', 'FD00001092', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x68656C6C6F, 'N', 'SE00001092', '0')" })
@@ -29,7 +29,7 @@ namespace EvlaVia.Tests
         [Fact]
         public void DeleteAndChangeOfOwnerAreAskedByTheRightTheyNeed()
         {
-            HttpClient brenna = Session("BRENNA");
+            HttpClient brenna = Session("BRENNA109");
             string main = brenna.GetStringAsync(site.Url + "Main.aspx").Result;
             // the menu's refusal: the code's message (A49)
             Assert.Contains("var mnuNoRight = 'You do not have the rights for this operation.'", main);

@@ -20,7 +20,7 @@ namespace EvlaVia.Tests
         public void AWorkflowWithARunningInstanceIsRefusedAndOneWithoutIsDeleted()
         {
             Sql("INSERT INTO WFMASTER (WFID, WFNAME, WFDESC, CREATEDBY) VALUES ('WF00010901', 'Busy 109', '', 'UR0001'), ('WF00010902', 'Idle 109', '', 'UR0001')");
-            Sql("INSERT INTO WFINSTANCEMASTER (INSTANCEID, WFID, WFNAME_LOG, DOCIDS, INITIATEDATE, INITIATEDBY_LOG, PROCESSID, CURRENTSTEP, CURRENTSTEPNAME) VALUES (1091, 'WF00010901', 'Busy 109', 'FL00000001', GETDATE(), 'ADMIN', 10911, 'ST00010901', 'Approve')");
+            Sql("INSERT INTO WFINSTANCEMASTER (INSTANCEID, WFID, WFNAME_LOG, DOCIDS, INITIATEDATE, INITIATEDBY_LOG, PROCESSID, CURRENTSTEP, CURRENTSTEPNAME) VALUES (1091, 'WF00010901', 'Busy 109', 'FL00010901', GETDATE(), 'ADMIN', 10911, 'ST00010901', 'Approve')");
             LoginToExplorer();
             string list = Get("WFList.aspx");
             // the page tells SW29 from SW26 by SW29's opening words
@@ -33,6 +33,8 @@ namespace EvlaVia.Tests
             Post("WFList.aspx", list, new Dictionary<string, string> { { "__EVENTTARGET", "callbackMain" }, { "__EVENTARGUMENT", "DeleteWF" }, { "GrdMain$FocusedRow", keys.IndexOf("WF00010902").ToString() } });
             Assert.Equal(0, Sql("SELECT COUNT(*) FROM WFMASTER WHERE WFID = 'WF00010902'"));
             Assert.Equal(1, Sql("SELECT COUNT(*) FROM WFMASTER WHERE WFID = 'WF00010901'"));
+            Sql("DELETE FROM WFINSTANCEMASTER WHERE INSTANCEID = 1091");
+            Sql("DELETE FROM WFMASTER WHERE WFID = 'WF00010901'");
         }
     }
 }
