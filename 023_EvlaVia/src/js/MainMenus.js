@@ -47,8 +47,8 @@ document.addEventListener('click', function (x) {
   var ids = mnuMarked(), i = ids.indexOf(c.textContent); if (i < 0) ids.push(c.textContent); else ids.splice(i, 1); mnuMark(ids);
 }, true);
 document.addEventListener('DOMContentLoaded', function () { var s = document.createElement('style'); s.textContent = '#GrdMain tr.mnuMarked td { background: #cfe0f5; }'; document.head.appendChild(s); mnuMark(mnuMarked()); });
-// the actions whose pages and post-backs ask no right (delete one item, import, change owner, ownership): the right they
-// need asked first (Main's CheckFileFolderRights), else the code's message (A49, mnuNoRight from Main.aspx)
+// the actions whose pages and post-backs ask no right (delete one item, import, upload and scanned files, change owner,
+// ownership): the right they need asked first (Main's CheckFileFolderRights), else the code's message (A49, mnuNoRight)
 function mnuRight(id, right, go) { mnuPage('CheckFileFolderRights', { FFID: id, FR: right }).then(function (r) { if (r == 'T') go(); else alert(window.mnuNoRight); }); }
 function mnuNeed(id, what) { if (!id) alert('Select ' + (what || 'a folder or file') + ' first.'); return !!id; }
 
@@ -64,8 +64,8 @@ function OnMainMenuItemClick(s, e) {
     case 'TINewFolder': if (mnuNeed(fd, 'a cabinet or folder')) mnuOpen('NewFolder.aspx?PID=' + q(fd), 'New folder'); break;
     case 'TINewRecord': if (mnuNeed(fd, 'a folder')) mnuOpen('RTNNewRecord.aspx?FDID=' + q(fd) + '&CallFromRecord=1', 'New record'); break;
     case 'TIImport': case 'TIImportFile': if (mnuNeed(fd, 'a folder')) mnuRight(fd, 'NEWFILE', function () { mnuOpen('ImportFileEx.aspx?FDID=' + q(fd), 'Import'); }); break;
-    case 'TIUploadFile': if (mnuNeed(fd, 'a folder')) mnuOpen('UploadFile.aspx?FolderID=' + q(fd), 'Upload'); break;
-    case 'TIScan': if (mnuNeed(fd, 'a folder')) mnuOpen('SylaLin.aspx?FDID=' + q(fd), 'Scanned files'); break;
+    case 'TIUploadFile': if (mnuNeed(fd, 'a folder')) mnuRight(fd, 'NEWFILE', function () { mnuOpen('UploadFile.aspx?FolderID=' + q(fd), 'Upload'); }); break;
+    case 'TIScan': if (mnuNeed(fd, 'a folder')) mnuRight(fd, 'NEWFILE', function () { mnuOpen('SylaLin.aspx?FDID=' + q(fd), 'Scanned files'); }); break;
     case 'TIDownload': if (mnuNeed(mnuRowID(), 'a file')) window.open('DownloadFile.aspx?FLID=' + q(mnuRowID()) + '&EVENT=3', '_blank'); break;
     case 'TIDelete': if (mnuNeed(it.id)) mnuRight(it.id, 'OVERWRITEANDDELETE', function () { if (confirm('Delete ' + it.name + '?')) __doPostBack('', 'DeleteFileFolderList##' + it.id + '##' + it.grid); }); break;
     case 'TIRecycleBin': mnuOpen('RecycleBin.aspx', 'Recycle bin'); break;
