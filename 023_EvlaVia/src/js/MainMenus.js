@@ -81,10 +81,10 @@ function OnMainMenuItemClick(s, e) {
     case 'TICFindDuplicate': mnuOpen('FindDuplicates.aspx', 'Find duplicates'); break;   // shown with the analytics tools (ShowAnalyticsTool)
     case 'TIEforms': location.href = 'eForms/eFormHome.aspx'; break;
     case 'TITasks': location.href = 'TaskMain.aspx'; break;
-    case 'Properties': if (mnuNeed(it.id)) mnuOpen('PropertyForm.aspx?FID=' + q(it.id), 'Properties'); break;
+    // Security: the property form, whose Security tab edits the item's users and groups (AddSecurity is its picker)
+    case 'Properties': case 'Security': if (mnuNeed(it.id)) mnuOpen('PropertyForm.aspx?FID=' + q(it.id), 'Properties'); break;
     case 'Profile': if (mnuNeed(it.id)) mnuOpen('ViewProfile.aspx?FID=' + q(it.id), 'Profile'); break;
     case 'Rename': if (mnuNeed(it.id)) mnuOpen('Rename.aspx?FID=' + q(it.id + '*' + it.grid + '*' + it.name), 'Rename'); break;
-    case 'Security': if (mnuNeed(it.id)) mnuOpen('AddSecurity.aspx?MODE=N&FFID=' + q(it.id), 'Security'); break;
     case 'Relation': if (mnuNeed(it.id, 'a file')) mnuOpen('RelationForm.aspx?FID=' + q(it.id), 'Relations'); break;
     case 'Ownership': if (mnuNeed(it.id)) mnuRight(it.id, 'CHANGEOWNER', function () { mnuOpen('Ownership.aspx?FFID=' + q(it.id) + '&OWNERSHIPID=', 'Ownership'); }); break;
     case 'ChangeOwner': if (mnuNeed(it.id)) mnuRight(it.id, 'CHANGEOWNER', function () { mnuOpen('ChangeOwner.aspx?FFID=' + q(it.id) + '&OWNERID=' + q(mnuValue(it.id, 7)), 'Change owner'); }); break;
