@@ -67,7 +67,7 @@ function ShowFullScreen() {
 function PreviewAsPDF() {
   var a = (sessionStorage.getItem('asked') || '').split('||'), q = encodeURIComponent;
   mnuPage('OpenPDFFile', {}).then(function (r) {
-    if (r == 'NORIGHTS') return alert('You have no rights to read this document.');
+    if (r == 'NORIGHTS') return alert(window.mnuNoRight);
     return r || fetch('pdfblobconverted.aspx?FID=' + q(a[0]) + '&FNAME=' + q(a[1] || '')).then(function (x) { return x.blob(); }).then(URL.createObjectURL);
   }).then(function (u) { if (u) mnuOpen('ViewPdf.aspx?file=' + q(u), 'Preview as PDF'); });
 }
