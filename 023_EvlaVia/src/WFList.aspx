@@ -25,8 +25,8 @@
   function DeleteWorkflow() {
     var i = GrdMain.GetFocusedRowIndex();
     if (i < 0) return;
-    fetch('Main.aspx/CheckWFreference', { method: 'POST', headers: { 'Content-Type': 'application/json; charset=utf-8' }, body: JSON.stringify({ WFID: GrdMain.GetRowKey(i) }) })
-      .then(function (r) { return r.json(); }).then(function (r) { if (r.d.indexOf(wfInUse) == 0) alert(r.d); else if (r.d && confirm(r.d)) callbackMain.PerformCallback('DeleteWF'); });
+    parent.mnuPage('CheckWFreference', { WFID: GrdMain.GetRowKey(i) })
+      .then(function (r) { if (r.indexOf(wfInUse) == 0) alert(r); else if (r && confirm(r)) callbackMain.PerformCallback('DeleteWF'); });
   }
   function CloseWorkflowPage(r) { _GeneralWindowWFList.Hide(); if (r != 'F') __doPostBack('', 'REFRESHGRID'); }
 </script></head>
