@@ -30,7 +30,7 @@ function DeleteShare() {
     <dx:ASPxPanel ID="pnlTitle" runat="server"><dx:PanelContent runat="server"><dx:ASPxImage ID="imgTitle" runat="server" /> <dx:ASPxLabel ID="lblTitle" runat="server" /></dx:PanelContent></dx:ASPxPanel>
     <dx:ASPxPageControl ID="pgctrlOption" runat="server"><TabPages><dx:TabPage Name="General" Text="General" /><dx:TabPage Name="Account" Text="Account" /><dx:TabPage Name="Share" Text="Shared links" /><dx:TabPage Name="OpenFile" Text="Open files" /></TabPages></dx:ASPxPageControl>
     <fieldset><legend>General</legend>
-      <dx:ASPxCheckBox ID="chkLogOut" runat="server" Text="Log out when the browser is idle for (minutes)" /> <dx:ASPxSpinEdit ID="spnLogout" runat="server" /><br />
+      <dx:ASPxCheckBox ID="chkLogOut" runat="server" Text="Log out when the browser is idle for (minutes)" ClientSideEvents-CheckedChanged="function(s,e){spnLogout.SetEnabled(s.GetChecked());}" /> <dx:ASPxSpinEdit ID="spnLogout" runat="server" ClientInstanceName="spnLogout" /><br />
       <dx:ASPxCheckBox ID="chkShowTasInNewkWindow" runat="server" Text="Open tasks in a new browser tab" /><br />
       <dx:ASPxCheckBox ID="chkShowDocViewer" runat="server" Text="Show the document preview" /><br />
       <dx:ASPxCheckBox ID="chkShowProfile" runat="server" Text="Show the profile panel" /><br />
