@@ -222,7 +222,7 @@ namespace EvlaVia
 
                 // The hidden fields pass the new values to client script. The flags are sent as
                 // "TRUE" or "FALSE".
-                hdnIdleTime.Value = spnLogout.Value.ToString();
+                hdnIdleTime.Value = chkLogOut.Checked ? spnLogout.Value.ToString() : "0";
                 hdnopentaskinnewpage.Value = chkShowTasInNewkWindow.Checked.ToString().ToUpper(Common.getculture());
                 hdnshowdocviewer.Value = chkShowDocViewer.Checked.ToString().ToUpper(Common.getculture());
                 hdnshowprofile.Value = chkShowProfile.Checked.ToString().ToUpper(Common.getculture());

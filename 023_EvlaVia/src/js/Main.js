@@ -129,15 +129,15 @@ window.addEventListener('load', function () {
   sessionStorage.removeItem('wfGridMenuAt'); sessionStorage.setItem('wfGridMenuFor', row ? at.key : '');
   if (row) row.querySelector('td').dispatchEvent(new MouseEvent('contextmenu', { bubbles: true, clientX: at.x, clientY: at.y }));
 });
-// Log out when the browser is idle (Options; hdnMainIdleTime, in minutes, 0: never): a use of the explorer or of a page in
-// its windows' frames starts the count again; at its end Main's killSession ends the session and the login page opens
+// Log out when the browser is idle (Options; hdnMainIdleTime, in minutes, 0: never; Options' OK sets it anew): a use of
+// the explorer or of a page in its windows' frames starts the count again; at its end Main's killSession ends the session
+// and the login page opens
 var mainUsed = Date.now(), mainUses = ['mousemove', 'mousedown', 'keydown', 'wheel', 'touchstart'];
 function mainUse() { mainUsed = Date.now(); }
 mainUses.forEach(function (n) { document.addEventListener(n, mainUse, true); });
 document.addEventListener('load', function (x) { try { var d = x.target.contentDocument; if (d) mainUses.forEach(function (n) { d.addEventListener(n, mainUse, true); }); } catch (e) { } }, true);
 window.addEventListener('load', function () {
-  var idle = parseInt(field('hdnMainIdleTime').value) * 60000;
-  if (idle > 0) var t = setInterval(function () { if (Date.now() - mainUsed >= idle) { clearInterval(t); mnuPage('killSession', {}).then(function () { location.href = 'Default.aspx'; }); } }, 5000);
+  var t = setInterval(function () { var idle = parseInt(field('hdnMainIdleTime').value) * 60000; if (idle > 0 && Date.now() - mainUsed >= idle) { clearInterval(t); mnuPage('killSession', {}).then(function () { location.href = 'Default.aspx'; }); } }, 5000);
 });
 // Closing the explorer's tab or window ends the session (Main's Logout_TabClose). The explorer's own post-backs and
 // navigations (also those its windows start) raise the browser's navigate event first, which a closed tab does not (one
