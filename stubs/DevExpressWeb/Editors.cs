@@ -625,7 +625,11 @@ namespace DevExpress.Web
                 writer.AddStyleAttribute("background", "url('" + ResolveClientUrl(ImageUrl) + "') center no-repeat");
             }
             string click = ClientSideEvents.Click;
-            if (!string.IsNullOrEmpty(click)) writer.AddAttribute(HtmlTextWriterAttribute.Onclick, "(" + click + ")(window['" + (ClientInstanceName ?? ClientID) + "'] || this, {processOnServer: " + (AutoPostBack ? "true" : "false") + "});");
+            string onclick = string.IsNullOrEmpty(click) ? "" : "(" + click + ")(window['" + (ClientInstanceName ?? ClientID) + "'] || this, {processOnServer: " + (AutoPostBack ? "true" : "false") + "});";
+            // a button that posts and causes validation runs the page's client validation of its group first, as WebForms' Button does
+            if (AutoPostBack && CausesValidation && Page != null && Page.GetValidators(ValidationGroup).Count > 0)
+                onclick += Page.ClientScript.GetPostBackEventReference(new PostBackOptions(this) { PerformValidation = true, ValidationGroup = ValidationGroup, ClientSubmit = false }, false);
+            if (onclick != "") writer.AddAttribute(HtmlTextWriterAttribute.Onclick, onclick);
             base.AddAttributesToRender(writer);
         }
         protected override void OnPreRender(EventArgs e) { base.OnPreRender(e); if (Page != null) Page.RegisterRequiresRaiseEvent(this); }
