@@ -385,16 +385,32 @@ namespace EvlaVia
                     DataTable security = (DataTable)Session["dtSecurity"];
                     if (rdSecurity1.Checked && security != null)
                     {
-                        string secId = OtherRow["SECURITYID"].ToString();
-                        if (secId == "" || secId == OtherRow["PARENTSECURITYID"].ToString() || IsTemplate(con, tran, secId))
+                        string secId = OtherRow["SECURITYID"].ToString(), name = "";
+                        short shown;   // as the form shows the id: 1 the parent's (or no TEMPLATEMASTER row), 2 the item's own, 3 a user template
+                        using (var display = new PropertyDisplay()) shown = display.RadioSelection(secId, OtherRow["PARENTSECURITYID"].ToString(), ref name);
+                        if (secId == "" || secId == OtherRow["PARENTSECURITYID"].ToString() || shown == 3)
                         {
-                            using (var cmd = new SqlCommand("SELECT ISNULL(MAX(CONVERT(INT, SUBSTRING(SECURITYID, 3, 8))), 0) + 1 FROM SECURITYTEMPLATE WHERE SECURITYID LIKE 'SE%'", con, tran))
-                                secId = "SE" + Convert.ToInt32(cmd.ExecuteScalar()).ToString("00000000");
+                            // a new id with its TEMPLATEMASTER row (USERTEMPLATE 0), by which RadioSelection knows it as the item's own; its rows follow
+                            using (var cmd = new SqlCommand("NEWSECURITYTEMPLATE", con, tran) { CommandType = CommandType.StoredProcedure })
+                            {
+                                cmd.Parameters.AddWithValue("@SNAME", FFID);
+                                cmd.Parameters.AddWithValue("@SDESC", txtName.Text.Trim());
+                                cmd.Parameters.AddWithValue("@USERTEMP", false);
+                                cmd.Parameters.AddWithValue("@USERFLAG", "");
+                                cmd.Parameters.AddWithValue("@RIGHTFLAG", "");
+                                cmd.Parameters.AddWithValue("@UID", clsAppSetting.ApplicationSetting.UserID);
+                                cmd.Parameters.Add("@SETEMPID", SqlDbType.Char, 10).Direction = ParameterDirection.Output;
+                                cmd.ExecuteNonQuery();
+                                secId = cmd.Parameters["@SETEMPID"].Value.ToString().Trim();
+                            }
                             OtherRow["SECURITYID"] = secId;
                         }
+                        else if (shown == 1)   // an id of the item's own with no TEMPLATEMASTER row (as NEWFOLDER makes one): given its row
+                            Exec(con, tran, "INSERT INTO TEMPLATEMASTER (TEMPLATEID, TEMPNAME, TEMPDESC, TEMPTYPE, USERTEMPLATE) VALUES (@p0, @p1, @p2, 'SE', 0)", secId, FFID, txtName.Text.Trim());
                         Exec(con, tran, "DELETE FROM SECURITYTEMPLATE WHERE SECURITYID = @p0", secId);
                         foreach (DataRow r in security.Rows)
                         {
+                            if (r["GUID"].ToString() == "GR0001" && r["USER"].ToString() == "Administrator") continue;   // the row ClsSecurity.FillAdminOwner shows, not stored
                             string rights = "";
                             for (int c = 2; c < security.Columns.Count && rights.Length < 12; c++) rights += r[c].ToString() == "Y" ? "Y" : "N";
                             Exec(con, tran, "INSERT INTO SECURITYTEMPLATE (SECURITYID, USERID, URIGHTS) VALUES (@p0, @p1, @p2)", secId, r["GUID"].ToString(), rights);
