@@ -9,14 +9,10 @@
 <script type="text/javascript">
 function HideProcessWindow() { }
 function ShowProcessWindow() { }
-// OK's answer (its script comes before the fields) hands the idle time it stored to the explorer (its hdnMainIdleTime),
-// which then counts with it
-function OnCloseClick() {
-  if (document.readyState == 'loading') return document.addEventListener('DOMContentLoaded', OnCloseClick);
-  var idle = document.getElementById('hdnIdleTime').value, p = window.opener || parent;
-  if (idle && p.field) p.field('hdnMainIdleTime').value = idle;
-  if (window.opener) window.close(); else if (parent.HideGeneralWindow) parent.HideGeneralWindow();
-}
+// OK's answer (its script comes before the fields: it runs once they are read) hands the idle time it stored to the
+// explorer (its hdnMainIdleTime), which then counts with it
+function handOnIdleTime() { var idle = document.getElementById('hdnIdleTime').value, p = window.opener || parent; if (idle && p.field) p.field('hdnMainIdleTime').value = idle; }
+function OnCloseClick() { if (document.readyState == 'loading') return document.addEventListener('DOMContentLoaded', OnCloseClick); handOnIdleTime(); if (window.opener) window.close(); else if (parent.HideGeneralWindow) parent.HideGeneralWindow(); }
 // Change password opens Change_Password in GeneralWindowChangePWd, which its success closes (ClosePassword)
 function ClosePassword(r) { GeneralWindowChangePWd.Hide(); }
 function DeleteShare() {
