@@ -419,7 +419,15 @@ namespace EvlaVia
                     else if (rdSecurity2.Checked && cbSecurityTemplate.Value != null)
                         OtherRow["SECURITYID"] = cbSecurityTemplate.Value.ToString();
                     if (OtherRow["SECURITYID"].ToString() != "")
+                    {
+                        object was;   // a folder's id before: the files and folders below it that hold it (down the tree) follow it
+                        using (var cmd = new SqlCommand("SELECT SECURITYID FROM " + table + " WHERE " + key + " = @p0", con, tran)) { cmd.Parameters.AddWithValue("@p0", FFID); was = cmd.ExecuteScalar(); }
                         Exec(con, tran, "UPDATE " + table + " SET SECURITYID = @p0 WHERE " + key + " = @p1", OtherRow["SECURITYID"].ToString(), FFID);
+                        if (!file)
+                            foreach (string below in new[] { "CONTAINER SET SECURITYID = @p0 WHERE FOLDERID", "FOLDERSTRUCTURE SET SECURITYID = @p0 WHERE FOLDERHEADER" })
+                                Exec(con, tran, "WITH T AS (SELECT FOLDERID FROM FOLDERSTRUCTURE WHERE FOLDERID = @p1 UNION ALL SELECT F.FOLDERID FROM FOLDERSTRUCTURE F INNER JOIN T ON F.FOLDERHEADER = T.FOLDERID WHERE F.SECURITYID = @p2) " +
+                                    "UPDATE " + below + " IN (SELECT FOLDERID FROM T) AND SECURITYID = @p2", OtherRow["SECURITYID"].ToString(), FFID, was);
+                    }
 
                     // audit: the parent's or a template's id, or the item's own events
                     if (DSProperty.Tables.Contains("Audit"))
