@@ -3099,7 +3099,7 @@ BEGIN
 END
 GO
 -- 023 EvlaVia (NewCabinet, NewFolder, the REST API) and 015: a new cabinet (FHEAD NULL) or folder
--- under FHEAD, its ID in FOLDERID. Security: the template SEID when SEFLAG is 1, else a new template of the users/groups
+-- under FHEAD, its ID in FOLDERID. Security: SEID when given (the parent's or a template's), else a new template of the users/groups
 -- USERVALUE with the rights RIGHTVALUE (both comma-separated, twelve Y/N letters a user) and the administrators'
 -- group with every right. Audit ATID, profile PFID, icon, notes, flag and document-id pattern as given; the folder's own
 -- profile PROFILEID with its index values PROPERTYIDS/PROPERTYVALS (lists ended by '♠') when given (NewFolder).
@@ -3122,7 +3122,7 @@ BEGIN
     DECLARE @NUM INT, @SECID VARCHAR(10), @P1 INT, @P2 INT
     SELECT @NUM = ISNULL(MAX(CONVERT(INT, SUBSTRING(FOLDERID, 3, 8))), 0) + 1 FROM FOLDERSTRUCTURE WHERE FOLDERID <> 'FD99999998'
     SET @FOLDERID = 'FD' + RIGHT('00000000' + CONVERT(VARCHAR(8), @NUM), 8)
-    IF @SEFLAG = 1 AND ISNULL(@SEID, '') <> ''
+    IF ISNULL(@SEID, '') <> ''
         SET @SECID = @SEID
     ELSE
     BEGIN

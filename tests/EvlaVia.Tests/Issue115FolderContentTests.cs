@@ -3,7 +3,7 @@ using Xunit;
 namespace EvlaVia.Tests
 {
     /// <summary>Issue 115, 3: a folder set back to its parent's rights takes the files and subfolders below it that were on
-    /// its id; a file with an id of its own keeps it.</summary>
+    /// its id; a file with an id of its own keeps it. A folder made in a folder is on its parent's id.</summary>
     [Collection("site")]
     public class Issue115FolderContentTests : SitePage
     {
@@ -31,6 +31,15 @@ namespace EvlaVia.Tests
             foreach (string item in new[] { "FOLDERSTRUCTURE WHERE FOLDERID = 'FD00001151'", "CONTAINER WHERE FILEID = 'FL00001151'", "FOLDERSTRUCTURE WHERE FOLDERID = 'FD00001152'", "CONTAINER WHERE FILEID = 'FL00001152'", "CONTAINER WHERE FILEID = 'FL00001153'" })
                 ids += Sql("SELECT SECURITYID FROM " + item) + " ";
             Assert.Equal("SE00001150 SE00001150 SE00001150 SE00001150 SE00001153 ", ids);
+        }
+
+        [Fact]
+        public void NewFolderTakesItsParentsRights()
+        {
+            LoginToExplorer();
+            const string url = "NewFolder.aspx?PID=FD00001150";
+            Post(url, Get(url), "__EVENTARGUMENT", "PerformSave##1", "txtName", "Made115", "txtDesc", "", "txtNotes", "", "rdType", "0");
+            Assert.Equal("SE00001150", Sql("SELECT SECURITYID FROM FOLDERSTRUCTURE WHERE FOLDERNAME = 'Made115' AND FOLDERHEADER = 'FD00001150'"));
         }
     }
 }
