@@ -8,7 +8,7 @@
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>Properties</title><link rel="stylesheet" href="css/site.css" />
-<script type="text/javascript">function HideProcessWindow() { } function ClosePropertyPage() { if (parent.GeneralWindow) parent.GeneralWindow.Hide(); }
+<script type="text/javascript">function HideProcessWindow() { } function showMessage(m) { alert(m); } function ClosePropertyPage() { if (parent.GeneralWindow) parent.GeneralWindow.Hide(); }
 // OK and Apply: the profile picked in the Profiles tab (its PROFILEID; 0 when the tab was not opened)
 function PickedProfile() { var r = document.querySelector('#gvProfile input[name=gvProfileDefault]:checked'); return r ? r.value : '0'; }</script></head>
 <body>
@@ -109,10 +109,10 @@ function PickedProfile() { var r = document.querySelector('#gvProfile input[name
     <dx:ASPxRadioButton ID="rdSecurity1" runat="server" Text="Custom" GroupName="rdSecurity" onclick="__doPostBack('','SecuritySelectionChanged##1');" /><br />
     <dx:ASPxRadioButton ID="rdSecurity2" runat="server" Text="From template" GroupName="rdSecurity" onclick="__doPostBack('','SecuritySelectionChanged##2');" /><br />
     <dx:ASPxComboBox ID="cbSecurityTemplate" runat="server" /><br />
-    <dx:ASPxGridView ID="gvSecurity" runat="server" KeyFieldName="GUID" OnDataBinding="gvSecurity_DataBinding" /><br />
+    <dx:ASPxGridView ID="gvSecurity" runat="server" ClientInstanceName="gvSecurity" KeyFieldName="GUID" OnDataBinding="gvSecurity_DataBinding" /><br />
     <dx:ASPxCheckBox ID="chkSecurity" runat="server" Text="Security" /><br />
-    <dx:ASPxButton ID="btnRemoveSecurity" runat="server" Text="Remove Security" AutoPostBack="false" />
-    <dx:ASPxButton ID="btnEditSecurity" runat="server" Text="Edit Security" AutoPostBack="false" />
+    <dx:ASPxButton ID="btnRemoveSecurity" runat="server" Text="Remove Security" AutoPostBack="false" ClientSideEvents-Click="function(){var id = gvSecurity.GetRowKey(gvSecurity.GetFocusedRowIndex()); if (id) __doPostBack('', 'remove_securityright##' + id);}" />
+    <dx:ASPxButton ID="btnEditSecurity" runat="server" Text="Edit Security" AutoPostBack="false" ClientSideEvents-Click="function(){var id = gvSecurity.GetRowKey(gvSecurity.GetFocusedRowIndex()); if (id) window.open('AddSecurity.aspx?MODE=E&amp;GUID=' + encodeURIComponent(id) + '&amp;FFID=' + new URLSearchParams(location.search).get('FID'), 'AddSecurity');}" />
     <dx:ASPxButton ID="btnAddSecurity" runat="server" Text="Add Security" AutoPostBack="false" ClientSideEvents-Click="function(){window.open('AddSecurity.aspx?MODE=N&amp;FFID=' + new URLSearchParams(location.search).get('FID'), 'AddSecurity');}" />
     <dx:ASPxLabel ID="lblOwnerName" runat="server" Text="Owner Name" />
     <asp:HiddenField ID="hdnOwnerId" runat="server" />

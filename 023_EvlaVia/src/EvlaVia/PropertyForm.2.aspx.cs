@@ -375,7 +375,7 @@ namespace EvlaVia
                         DataRow[] dr = ((DataTable)Session["dtSecurity"]).Select("GUID ='" + strguid + "'");
                         if (dr.Length > 0)
                         {
-                            if (dr[0]["CHANGE OWNER"].ToString() == "Y" && dr[0]["CHANGE SECURITY"].ToString() == "Y")
+                            if (dr[0]["CHANGEOWNER"].ToString() == "Y" && dr[0]["CHANGESECURITY"].ToString() == "Y")
                             {
                                 if (!(clsAppSetting.ApplicationSetting.IsAdmin))
                                 {
