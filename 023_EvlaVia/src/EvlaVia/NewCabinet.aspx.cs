@@ -41,6 +41,7 @@ namespace EvlaVia
                     _phiddenfield["OPENFOR"] = "New";
                     pageNewCabinet.ActiveTabPage = pageNewCabinet.TabPages.FindByName("General");
                     Session["dtSection"] = null;
+                    Session["dtSecurity"] = null;
                     clsSQLDBOperation objDB2 = new clsSQLDBOperation(Common.GetConnStr());
                     DataTable dtTemp;
                     objDB2.OpenConnection();
@@ -99,6 +100,9 @@ namespace EvlaVia
                             Session["dtSecurity"] = null;
                             Session["dtSecurity"] = dtTemp;
                             gvSecurity.ControlStyle.BackColor = Color.White;
+                            chkSecurityTemplate.Checked = false;
+                            btnSecAdd.ClientEnabled = btnSecEdit.ClientEnabled = btnSecRemove.ClientEnabled = true;
+                            cmbSecurity.ClientVisible = false;
                             gvSecurity.DataSource = dtTemp;
                             gvSecurity.AutoGenerateColumns = true;
                             gvSecurity.DataBind();
