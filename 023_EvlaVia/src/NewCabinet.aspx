@@ -60,16 +60,16 @@ document.addEventListener('change', function (x) {
   </dx:ASPxGridView>
   <%-- the Security tab ("Security" post-back) starts the cabinet's rights (Session dtSecurity) from the groups' own; the
        template tick lists the templates (FillSecurityTemplate) or, cleared, starts them again; a template chosen
-       (refresh_cmbsecurity) takes its rights; Add/Edit open AddSecurity.aspx, whose Update_GvSecurity post-back adds or
+       (refresh_cmbsecurity) takes its rights; Add/Edit (on once the part is loaded) open AddSecurity.aspx, whose Update_GvSecurity post-back adds or
        changes a row; Remove posts remove_securityright##<GUID>; the grid binds again on each post-back from the list --%>
   <dx:ASPxButton ID="btnSecurityTab" runat="server" Text="Security" AutoPostBack="false" ClientSideEvents-Click="function(s,e){ __doPostBack('', 'Security'); }" />
   <dx:ASPxCheckBox ID="chkSecurityTemplate" runat="server" Text="Security Template" ClientSideEvents-CheckedChanged="function(s){ __doPostBack('', s.GetChecked() ? 'FillSecurityTemplate' : 'Security'); }" />
   <asp:UpdatePanel ID="updCmbProfile" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxComboBox ID="cmbSecurity" runat="server" ClientVisible="false" ClientSideEvents-SelectedIndexChanged="function(){ __doPostBack('', 'refresh_cmbsecurity'); }" />
   <dx:ASPxGridView ID="gvSecurity" runat="server" ClientInstanceName="gvSecurity" KeyFieldName="GUID" DataSource='<%# Session["dtSecurity"] %>' />
-  <dx:ASPxButton ID="btnSecRemove" runat="server" Text="Remove" AutoPostBack="false" ClientSideEvents-Click="function(){ var id = gvSecurity.GetRowKey(gvSecurity.GetFocusedRowIndex()); if (id) __doPostBack('', 'remove_securityright##' + id); }" />
-  <dx:ASPxButton ID="btnSecEdit" runat="server" Text="Edit" AutoPostBack="false" ClientSideEvents-Click="function(){ var id = gvSecurity.GetRowKey(gvSecurity.GetFocusedRowIndex()); if (id) window.open('AddSecurity.aspx?MODE=E&amp;GUID=' + encodeURIComponent(id), 'AddSecurity'); }" />
-  <dx:ASPxButton ID="btnSecAdd" runat="server" Text="Add" AutoPostBack="false" ClientSideEvents-Click="function(){ window.open('AddSecurity.aspx?MODE=N', 'AddSecurity'); }" />
+  <dx:ASPxButton ID="btnSecRemove" runat="server" Text="Remove" AutoPostBack="false" ClientEnabled="false" ClientSideEvents-Click="function(){ var id = gvSecurity.GetRowKey(gvSecurity.GetFocusedRowIndex()); if (id) __doPostBack('', 'remove_securityright##' + id); }" />
+  <dx:ASPxButton ID="btnSecEdit" runat="server" Text="Edit" AutoPostBack="false" ClientEnabled="false" ClientSideEvents-Click="function(){ var id = gvSecurity.GetRowKey(gvSecurity.GetFocusedRowIndex()); if (id) window.open('AddSecurity.aspx?MODE=E&amp;GUID=' + encodeURIComponent(id), 'AddSecurity'); }" />
+  <dx:ASPxButton ID="btnSecAdd" runat="server" Text="Add" AutoPostBack="false" ClientEnabled="false" ClientSideEvents-Click="function(){ window.open('AddSecurity.aspx?MODE=N', 'AddSecurity'); }" />
   <dx:ASPxPanel ID="ASPxPanel1" runat="server" />
   <dx:ASPxCheckBox ID="chkAuditTemplate" runat="server" Text="Audit Template" />
   <asp:UpdatePanel ID="updCmbAudit" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
