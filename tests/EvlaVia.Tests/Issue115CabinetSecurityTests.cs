@@ -13,8 +13,9 @@ namespace EvlaVia.Tests
         string Finish(string form, string name) => Post("NewCabinet.aspx", form, new Dictionary<string, string> { { "txtCabName", name },
             { "cbAlertFrequency", "Daily" }, { "__EVENTARGUMENT", "Finish" } });
 
-        /// <summary>The cabinet's rows (the administrators' always among them) and CLERK's rights.</summary>
-        string Rights(string name) => Sql("SELECT CAST(COUNT(*) AS VARCHAR(5)) + '|' + ISNULL(MAX(CASE WHEN USERID = 'UR0002' THEN URIGHTS END), '') FROM SECURITYTEMPLATE WHERE SECURITYID = (SELECT SECURITYID FROM FOLDERSTRUCTURE WHERE FOLDERNAME = '" + name + "')").ToString();
+        /// <summary>The cabinet's Administrators rows, ten for each Everyone row, and CLERK's rights (the other groups'
+        /// default rows are those that other tests add).</summary>
+        string Rights(string name) => Sql("SELECT CAST(SUM(CASE WHEN USERID = 'GR0001' THEN 1 WHEN USERID = 'GR0000' THEN 10 ELSE 0 END) AS VARCHAR(5)) + '|' + ISNULL(MAX(CASE WHEN USERID = 'UR0002' THEN URIGHTS END), '') FROM SECURITYTEMPLATE WHERE SECURITYID = (SELECT SECURITYID FROM FOLDERSTRUCTURE WHERE FOLDERNAME = '" + name + "')").ToString();
 
         [Fact]
         public void ANewCabinetKeepsTheRightsItsSecurityPartShowsElseTheDefaultOnes()
@@ -27,7 +28,7 @@ namespace EvlaVia.Tests
             form = Post("NewCabinet.aspx", form, "__EVENTARGUMENT", "Update_GvSecurity##N##GR0000##Everyone##YNNNNNNNNNNN");
             form = Post("NewCabinet.aspx", form, "__EVENTARGUMENT", "remove_securityright##GR0000");
             Finish(form, "Secured1152");
-            Assert.Equal("2|NNYYNNNNNNNN", Rights("Secured1152"));
+            Assert.Equal("1|NNYYNNNNNNNN", Rights("Secured1152"));
 
             // that cabinet's Properties > Security, then a new cabinet whose Security part is not opened
             string cabinet = Sql("SELECT FOLDERID FROM FOLDERSTRUCTURE WHERE FOLDERNAME = 'Secured1152'").ToString();
