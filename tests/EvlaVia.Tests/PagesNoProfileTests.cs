@@ -53,7 +53,9 @@ namespace EvlaVia.Tests
             // a user added as the user pages add one (UPDATEUSER), with the administrator's password
             if (Sql("SELECT COUNT(*) FROM USERMASTER WHERE USERNAME = 'SEEKER37'").ToString() == "0")
                 Sql("DECLARE @P NVARCHAR(MAX) = (SELECT PASSWARD FROM USERMASTER WHERE USERID = 'UR0001'); DECLARE @U CHAR(6); " +
-                    "EXEC UPDATEUSER 1, 0, 'SEEKER37', @P, 'Seeker', 'seeker@example.com', '', '', 'Y', NULL, 1, @U OUTPUT, 0, 1, 0");
+                    "EXEC UPDATEUSER 1, 0, 'SEEKER37', @P, 'Seeker', 'seeker@example.com', '', '', 'Y', NULL, 1, @U OUTPUT, 0, 1, 0; " +
+                    // with the List right on the file: a search lists only what the user may list (issue 118)
+                    "INSERT INTO SECURITYTEMPLATE (SECURITYID, USERID, URIGHTS) VALUES ('SE00000371', @U, 'YYYNNNNNNNNN'); UPDATE CONTAINER SET SECURITYID = 'SE00000371' WHERE FILEID = 'FL00000371'");
             var seeker = Session("SEEKER37");
             string main = seeker.GetStringAsync(site.Url + "Main.aspx").Result;
             string grid = Post(seeker, "Main.aspx", main, new Dictionary<string, string> { { "__EVENTARGUMENT", "LoadSearchbtnSearchMain_new1" }, { "btnSearchMain_new1", "quote37" } });

@@ -115,14 +115,20 @@ namespace EvlaVia.Classes
             }
         }
 
-        /// <summary>The search's rows as rows of the explorer grid (ClsGrid.GridTable's columns).</summary>
+        /// <summary>The search's rows the user may list, as rows of the explorer grid (ClsGrid.GridTable's columns).</summary>
         public DataTable FillMainGrid(DataSet dsSearch)
         {
             DataTable dt;
             using (var grid = new ClsGrid()) dt = grid.GridTable().Clone();
             if (dsSearch == null || dsSearch.Tables.Count == 0) return dt;
+            // ADVANCESEARCH's last result: the found items' security rows
+            DataTable dtSecurity = dsSearch.Tables[dsSearch.Tables.Count - 1];
             foreach (DataRow s in dsSearch.Tables[0].Rows)
             {
+                // as the explorer's rows (ClsGrid): a row whose LIST right fails for the user is not listed (the owner passes)
+                if (!Common.FileFolderRight(s["SEID"].ToString(), s["OWNERID"].ToString(), RIGHT.LIST, null,
+                    dtSecurity.Select("SECURITYID='" + s["SEID"] + "'")))
+                    continue;
                 DataRow dr = dt.NewRow();
                 Func<string, object> f = n => s.Table.Columns.Contains(n) ? s[n] : DBNull.Value;
                 string id = Convert.ToString(f("FFID")), name = Convert.ToString(f("FNAME"));
