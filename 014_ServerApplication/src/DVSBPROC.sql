@@ -3101,7 +3101,9 @@ GO
 -- 023 EvlaVia (NewCabinet, NewFolder, the REST API) and 015: a new cabinet (FHEAD NULL) or folder
 -- under FHEAD, its ID in FOLDERID. Security: SEID when given (the parent's or a template's), else a new template of the users/groups
 -- USERVALUE with the rights RIGHTVALUE (both comma-separated, twelve Y/N letters a user) and the administrators'
--- group with every right. Audit ATID, profile PFID, icon, notes, flag and document-id pattern as given; the folder's own
+-- group with every right, the item's own (TEMPLATEMASTER USERTEMPLATE 0, named by its id, as Properties makes one). Audit
+-- ATID, else with AUDITVALUE (NewCabinet's events, one 0/1 letter each after a leading 0) an audit template of the item's
+-- own (NEWAUDITTEMPLATE, USERTEMPLATE 0). Profile PFID, icon, notes, flag and document-id pattern as given; the folder's own
 -- profile PROFILEID with its index values PROPERTYIDS/PROPERTYVALS (lists ended by '♠') when given (NewFolder).
 CREATE PROCEDURE NEWFOLDER @OPERATION VARCHAR(20) = NULL, @FOLDER_STATUS VARCHAR(20) = NULL, @SRCFID VARCHAR(10) = NULL,
     @UID CHAR(6) = NULL, @FHEAD VARCHAR(10) = NULL, @FNAME NVARCHAR(255), @FDESC NVARCHAR(MAX) = NULL,
@@ -3128,6 +3130,7 @@ BEGIN
     BEGIN
         SELECT @NUM = ISNULL(MAX(CONVERT(INT, SUBSTRING(SECURITYID, 3, 8))), 0) + 1 FROM SECURITYTEMPLATE WHERE SECURITYID LIKE 'SE%'
         SET @SECID = 'SE' + RIGHT('00000000' + CONVERT(VARCHAR(8), @NUM), 8)
+        INSERT INTO TEMPLATEMASTER (TEMPLATEID, TEMPNAME, TEMPDESC, TEMPTYPE, USERTEMPLATE) VALUES (@SECID, @FOLDERID, @FNAME, 'SE', 0)
         INSERT INTO SECURITYTEMPLATE (SECURITYID, USERID, URIGHTS) VALUES (@SECID, 'GR0001', 'YYYYYYYYYYYY')
         WHILE ISNULL(@USERVALUE, '') <> '' AND CHARINDEX(',', @USERVALUE) > 0
         BEGIN
@@ -3139,6 +3142,8 @@ BEGIN
             SET @RIGHTVALUE = CASE WHEN @P2 > 0 THEN SUBSTRING(@RIGHTVALUE, @P2 + 1, LEN(@RIGHTVALUE)) ELSE '' END
         END
     END
+    IF ISNULL(@ATID, '') = '' AND ISNULL(@AUDITVALUE, '') <> ''
+        EXEC NEWAUDITTEMPLATE @FOLDERID, @FNAME, 0, 0, @AUDITVALUE, @UID, @ATID OUTPUT
     -- without a profile template, the default among the profiles PROFILEVALUE lists (its flag in DEFAULTVALUE is 1)
     DECLARE @PV VARCHAR(MAX), @DV VARCHAR(MAX)
     SET @PV = ISNULL(@PROFILEVALUE, '') + ','

@@ -405,7 +405,7 @@ namespace EvlaVia
                             }
                             OtherRow["SECURITYID"] = secId;
                         }
-                        else if (shown == 1)   // an id of the item's own with no TEMPLATEMASTER row (as NEWFOLDER makes one): given its row
+                        else if (shown == 1)   // an id of the item's own with no TEMPLATEMASTER row (as NEWFOLDER made them before it wrote this row): given its row
                             Exec(con, tran, "INSERT INTO TEMPLATEMASTER (TEMPLATEID, TEMPNAME, TEMPDESC, TEMPTYPE, USERTEMPLATE) VALUES (@p0, @p1, @p2, 'SE', 0)", secId, FFID, txtName.Text.Trim());
                         Exec(con, tran, "DELETE FROM SECURITYTEMPLATE WHERE SECURITYID = @p0", secId);
                         foreach (DataRow r in security.Rows)
