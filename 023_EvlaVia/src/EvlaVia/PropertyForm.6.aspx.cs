@@ -25,16 +25,6 @@ namespace EvlaVia
             }
         }
 
-        /// <summary>Whether id is a template's (TEMPLATEMASTER), shared with others: an item's own settings then get an id of their own.</summary>
-        static bool IsTemplate(SqlConnection con, SqlTransaction tran, string id)
-        {
-            using (var cmd = new SqlCommand("SELECT COUNT(*) FROM TEMPLATEMASTER WHERE TEMPLATEID = @p0", con, tran))
-            {
-                cmd.Parameters.AddWithValue("@p0", id);
-                return Convert.ToInt32(cmd.ExecuteScalar()) > 0;
-            }
-        }
-
         #region Tabs
         /// <summary>The available profiles, columns and sections are settings of a folder: a file's form hides them.</summary>
         private void TabVisibility(string FFID)
@@ -436,14 +426,30 @@ namespace EvlaVia
                         if (rdAudit1.Checked)
                         {
                             string flags = "0" + string.Concat(AuditFlags().Select(c => c.Checked ? "1" : "0"));
-                            if (auditId == "" || auditId == OtherRow["PARENTAUDITID"].ToString() || IsTemplate(con, tran, auditId))
+                            string name = "";
+                            short shown;   // as the form shows the id, as for the security above
+                            using (var display = new PropertyDisplay()) shown = display.RadioSelection(auditId, OtherRow["PARENTAUDITID"].ToString(), ref name);
+                            if (auditId == "" || auditId == OtherRow["PARENTAUDITID"].ToString() || shown == 3)
                             {
-                                using (var cmd = new SqlCommand("SELECT ISNULL(MAX(CONVERT(INT, SUBSTRING(AUDITTEMPID, 3, 8))), 0) + 1 FROM AUDITTEMPLATE WHERE AUDITTEMPID LIKE 'AT%'", con, tran))
-                                    auditId = "AT" + Convert.ToInt32(cmd.ExecuteScalar()).ToString("00000000");
-                                Exec(con, tran, "INSERT INTO AUDITTEMPLATE (AUDITTEMPID, AUDITFLG) VALUES (@p0, @p1)", auditId, flags);
+                                // a new id with its TEMPLATEMASTER row (USERTEMPLATE 0), by which RadioSelection knows it as the item's own
+                                using (var cmd = new SqlCommand("NEWAUDITTEMPLATE", con, tran) { CommandType = CommandType.StoredProcedure })
+                                {
+                                    cmd.Parameters.AddWithValue("@ANAME", FFID);
+                                    cmd.Parameters.AddWithValue("@ADESC", txtName.Text.Trim());
+                                    cmd.Parameters.AddWithValue("@USERTEMP", false);
+                                    cmd.Parameters.AddWithValue("@AUDITFLAG", flags);
+                                    cmd.Parameters.AddWithValue("@UID", clsAppSetting.ApplicationSetting.UserID);
+                                    cmd.Parameters.Add("@ATTEMPID", SqlDbType.Char, 10).Direction = ParameterDirection.Output;
+                                    cmd.ExecuteNonQuery();
+                                    auditId = cmd.Parameters["@ATTEMPID"].Value.ToString().Trim();
+                                }
                             }
                             else
+                            {
+                                if (shown == 1)   // an id of the item's own with no TEMPLATEMASTER row (as this save made them before): given its row
+                                    Exec(con, tran, "INSERT INTO TEMPLATEMASTER (TEMPLATEID, TEMPNAME, TEMPDESC, TEMPTYPE, USERTEMPLATE) VALUES (@p0, @p1, @p2, 'AT', 0)", auditId, FFID, txtName.Text.Trim());
                                 Exec(con, tran, "UPDATE AUDITTEMPLATE SET AUDITFLG = @p0 WHERE AUDITTEMPID = @p1", flags, auditId);
+                            }
                         }
                         else if (rdAudit2.Checked && cbAuditTemplate.Value != null)
                             auditId = cbAuditTemplate.Value.ToString();
