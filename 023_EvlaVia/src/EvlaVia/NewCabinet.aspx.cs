@@ -672,9 +672,9 @@ namespace EvlaVia
                         chkAudit_ProfileChange.Checked = Convert.ToBoolean(Convert.ToInt16(dtAudTemp.Rows[0]["AUDITFLG"].ToString().Substring(11, 1)));
                         chkAudit_SecurityChange.Checked = Convert.ToBoolean(Convert.ToInt16(dtAudTemp.Rows[0]["AUDITFLG"].ToString().Substring(12, 1)));
                         chkAudit_OwnerChange.Checked = Convert.ToBoolean(Convert.ToInt16(dtAudTemp.Rows[0]["AUDITFLG"].ToString().Substring(13, 1)));
-                        chkAudit_DeleteRecycleBin.Checked = Convert.ToBoolean(Convert.ToInt16(dtAudTemp.Rows[0]["AUDITFLG"].ToString().Substring(14, 1)));
+                        chkAudit_Delete.Checked = Convert.ToBoolean(Convert.ToInt16(dtAudTemp.Rows[0]["AUDITFLG"].ToString().Substring(14, 1)));
                         chkAudit_Restore.Checked = Convert.ToBoolean(Convert.ToInt16(dtAudTemp.Rows[0]["AUDITFLG"].ToString().Substring(15, 1)));
-                        chkAudit_Delete.Checked = Convert.ToBoolean(Convert.ToInt16(dtAudTemp.Rows[0]["AUDITFLG"].ToString().Substring(16, 1)));
+                        chkAudit_DeleteRecycleBin.Checked = Convert.ToBoolean(Convert.ToInt16(dtAudTemp.Rows[0]["AUDITFLG"].ToString().Substring(16, 1)));
                         chkAudit_Export.Checked = Convert.ToBoolean(Convert.ToInt16(dtAudTemp.Rows[0]["AUDITFLG"].ToString().Substring(17, 1)));
                         chkAudit_Scanned.Checked = Convert.ToBoolean(Convert.ToInt16(dtAudTemp.Rows[0]["AUDITFLG"].ToString().Substring(18, 1)));
                         chkAudit_Overwrite.Checked = Convert.ToBoolean(Convert.ToInt16(dtAudTemp.Rows[0]["AUDITFLG"].ToString().Substring(19, 1)));

@@ -344,9 +344,9 @@ namespace EvlaVia
                             this.chkAudit_ProfileChange.Checked = Convert.ToBoolean(Convert.ToInt16(((DataSet)this.ViewState["DSProperty"]).Tables["Audit"].Rows[0]["AUDITFLG"].ToString().Substring(11, 1)));
                             this.chkAudit_SecurityChange.Checked = Convert.ToBoolean(Convert.ToInt16(((DataSet)this.ViewState["DSProperty"]).Tables["Audit"].Rows[0]["AUDITFLG"].ToString().Substring(12, 1)));
                             this.chkAudit_OwnerChange.Checked = Convert.ToBoolean(Convert.ToInt16(((DataSet)this.ViewState["DSProperty"]).Tables["Audit"].Rows[0]["AUDITFLG"].ToString().Substring(13, 1)));
-                            this.chkAudit_DeleteRecycleBin.Checked = Convert.ToBoolean(Convert.ToInt16(((DataSet)this.ViewState["DSProperty"]).Tables["Audit"].Rows[0]["AUDITFLG"].ToString().Substring(14, 1)));
+                            this.chkAudit_Delete.Checked = Convert.ToBoolean(Convert.ToInt16(((DataSet)this.ViewState["DSProperty"]).Tables["Audit"].Rows[0]["AUDITFLG"].ToString().Substring(14, 1)));
                             this.chkAudit_Restore.Checked = Convert.ToBoolean(Convert.ToInt16(((DataSet)this.ViewState["DSProperty"]).Tables["Audit"].Rows[0]["AUDITFLG"].ToString().Substring(15, 1)));
-                            this.chkAudit_Delete.Checked = Convert.ToBoolean(Convert.ToInt16(((DataSet)this.ViewState["DSProperty"]).Tables["Audit"].Rows[0]["AUDITFLG"].ToString().Substring(16, 1)));
+                            this.chkAudit_DeleteRecycleBin.Checked = Convert.ToBoolean(Convert.ToInt16(((DataSet)this.ViewState["DSProperty"]).Tables["Audit"].Rows[0]["AUDITFLG"].ToString().Substring(16, 1)));
                             this.chkAudit_Export.Checked = Convert.ToBoolean(Convert.ToInt16(((DataSet)this.ViewState["DSProperty"]).Tables["Audit"].Rows[0]["AUDITFLG"].ToString().Substring(17, 1)));
                             this.chkAudit_Scanned.Checked = Convert.ToBoolean(Convert.ToInt16(((DataSet)this.ViewState["DSProperty"]).Tables["Audit"].Rows[0]["AUDITFLG"].ToString().Substring(18, 1)));
                             this.chkAudit_Overwrite.Checked = Convert.ToBoolean(Convert.ToInt16(((DataSet)this.ViewState["DSProperty"]).Tables["Audit"].Rows[0]["AUDITFLG"].ToString().Substring(19, 1)));
@@ -412,9 +412,9 @@ namespace EvlaVia
                             this.chkAlert_ProfileChange.Checked = Convert.ToBoolean(Convert.ToInt16(((DataSet)this.ViewState["DSProperty"]).Tables["Alert"].Rows[0]["ALERTFLG"].ToString().Substring(11, 1)));
                             this.chkAlert_SecurityChange.Checked = Convert.ToBoolean(Convert.ToInt16(((DataSet)this.ViewState["DSProperty"]).Tables["Alert"].Rows[0]["ALERTFLG"].ToString().Substring(12, 1)));
                             this.chkAlert_OwnerChange.Checked = Convert.ToBoolean(Convert.ToInt16(((DataSet)this.ViewState["DSProperty"]).Tables["Alert"].Rows[0]["ALERTFLG"].ToString().Substring(13, 1)));
-                            this.chkAlert_DeleteRecycleBin.Checked = Convert.ToBoolean(Convert.ToInt16(((DataSet)this.ViewState["DSProperty"]).Tables["Alert"].Rows[0]["ALERTFLG"].ToString().Substring(14, 1)));
+                            this.chkAlert_Delete.Checked = Convert.ToBoolean(Convert.ToInt16(((DataSet)this.ViewState["DSProperty"]).Tables["Alert"].Rows[0]["ALERTFLG"].ToString().Substring(14, 1)));
                             this.chkAlert_Restore.Checked = Convert.ToBoolean(Convert.ToInt16(((DataSet)this.ViewState["DSProperty"]).Tables["Alert"].Rows[0]["ALERTFLG"].ToString().Substring(15, 1)));
-                            this.chkAlert_Delete.Checked = Convert.ToBoolean(Convert.ToInt16(((DataSet)this.ViewState["DSProperty"]).Tables["Alert"].Rows[0]["ALERTFLG"].ToString().Substring(16, 1)));
+                            this.chkAlert_DeleteRecycleBin.Checked = Convert.ToBoolean(Convert.ToInt16(((DataSet)this.ViewState["DSProperty"]).Tables["Alert"].Rows[0]["ALERTFLG"].ToString().Substring(16, 1)));
                             this.chkAlert_Export.Checked = Convert.ToBoolean(Convert.ToInt16(((DataSet)this.ViewState["DSProperty"]).Tables["Alert"].Rows[0]["ALERTFLG"].ToString().Substring(17, 1)));
                             this.chkAlert_Scanned.Checked = Convert.ToBoolean(Convert.ToInt16(((DataSet)this.ViewState["DSProperty"]).Tables["Alert"].Rows[0]["ALERTFLG"].ToString().Substring(18, 1)));
                             this.chkAlert_Overwrite.Checked = Convert.ToBoolean(Convert.ToInt16(((DataSet)this.ViewState["DSProperty"]).Tables["Alert"].Rows[0]["ALERTFLG"].ToString().Substring(19, 1)));
@@ -487,9 +487,10 @@ namespace EvlaVia
                                 this.cmbMonth.Value = ((DataSet)this.ViewState["DSProperty"]).Tables["Alert"].Rows[0]["FREQUENCYDAY"].ToString();
                             }
 
-                            // FREQUENCYTIME is parsed with the current culture, and an empty or
-                            // invalid value throws even for Immediate alerts.
-                            this.cmbAlertTime.DateTime = Convert.ToDateTime(((DataSet)this.ViewState["DSProperty"]).Tables["Alert"].Rows[0]["FREQUENCYTIME"].ToString());
+                            // FREQUENCYTIME is parsed with the current culture; an alert stored with
+                            // no time (an Immediate one) leaves the box empty.
+                            if (((DataSet)this.ViewState["DSProperty"]).Tables["Alert"].Rows[0]["FREQUENCYTIME"].ToString() != "")
+                                this.cmbAlertTime.DateTime = Convert.ToDateTime(((DataSet)this.ViewState["DSProperty"]).Tables["Alert"].Rows[0]["FREQUENCYTIME"].ToString());
 
 
                             // When an alert already exists, it can only be deleted here. Every

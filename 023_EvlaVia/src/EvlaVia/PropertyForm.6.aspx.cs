@@ -221,7 +221,7 @@ namespace EvlaVia
         {
             return new[] { chkAudit_View, chkAudit_ImportScan, chkAudit_Copy, chkAudit_Route, chkAudit_Rename, chkAudit_Move, chkAudit_CheckIn,
                 chkAudit_CheckOut, chkAudit_Version, chkAudit_AuditSetting, chkAudit_ProfileChange, chkAudit_SecurityChange, chkAudit_OwnerChange,
-                chkAudit_DeleteRecycleBin, chkAudit_Restore, chkAudit_Delete, chkAudit_Export, chkAudit_Scanned, chkAudit_Overwrite, chkAudit_Print,
+                chkAudit_Delete, chkAudit_Restore, chkAudit_DeleteRecycleBin, chkAudit_Export, chkAudit_Scanned, chkAudit_Overwrite, chkAudit_Print,
                 chkAudit_DocNoteChange, chkAudit_UndoCheckout, chkAudit_Shared, chkAudit_AssignFlag, chkAudit_WFInitiate, chkAudit_WFComplete,
                 chkAudit_WFCancel, chkAudit_SharedSpace };
         }
@@ -262,18 +262,24 @@ namespace EvlaVia
                 Exec(con, null, "DELETE FROM EMAILALERTFREQUENCY WHERE EMAILALERTID = @p0", NotifyId);
             }
         }
+        /// <summary>The alert event check boxes (chkAlert_*), in the order of the ALERTFLG digits 2..29 (as NewCabinet writes them).</summary>
+        ASPxCheckBox[] AlertFlags()
+        {
+            return new[] { chkAlert_View, chkAlert_ImportScan, chkAlert_Copy, chkAlert_Route, chkAlert_Rename, chkAlert_Move, chkAlert_CheckIn,
+                chkAlert_CheckOut, chkAlert_Version, chkAlert_AuditSetting, chkAlert_ProfileChange, chkAlert_SecurityChange, chkAlert_OwnerChange,
+                chkAlert_Delete, chkAlert_Restore, chkAlert_DeleteRecycleBin, chkAlert_Export, chkAlert_Scanned, chkAlert_Overwrite, chkAlert_Print,
+                chkAlert_DocNoteChange, chkAlert_UndoCheckout, chkAlert_Shared, chkAlert_AssignFlag, chkAlert_WFInitiate, chkAlert_WFComplete,
+                chkAlert_WFCancel, chkAlert_SharedSpace };
+        }
         /// <summary>A new alert: no events checked, the user's address, editable.</summary>
         private void ResetEmailAlertFlags()
         {
-            foreach (ASPxCheckBox c in new[] { chkAlert_CheckAll, chkAlert_View, chkAlert_ImportScan, chkAlert_Copy, chkAlert_Route, chkAlert_Rename,
-                chkAlert_Move, chkAlert_CheckIn, chkAlert_CheckOut, chkAlert_Version, chkAlert_AuditSetting, chkAlert_ProfileChange,
-                chkAlert_SecurityChange, chkAlert_OwnerChange, chkAlert_DeleteRecycleBin, chkAlert_Restore, chkAlert_Delete, chkAlert_Export,
-                chkAlert_Scanned, chkAlert_Overwrite, chkAlert_Print, chkAlert_DocNoteChange, chkAlert_UndoCheckout, chkAlert_Shared,
-                chkAlert_AssignFlag, chkAlert_WFInitiate, chkAlert_WFComplete, chkAlert_WFCancel, chkAlert_SharedSpace, chkAlert_Inherit })
+            foreach (ASPxCheckBox c in AlertFlags().Concat(new[] { chkAlert_CheckAll, chkAlert_Inherit }))
             {
                 c.Checked = false;
                 c.ClientEnabled = true;
             }
+            foreach (ASPxEditBase c in new ASPxEditBase[] { cmbNotifyType, cmbDay, cmbMonth, cmbAlertTime, txtEmailAlertName, txtUserEmail }) c.ClientEnabled = true;
             txtEmailAlertName.Text = "";
             txtUserEmail.Text = clsAppSetting.ApplicationSetting.UserEmail;
             hdnEmailAlertName.Value = "";
@@ -312,7 +318,7 @@ namespace EvlaVia
 
         #region Save
         /// <summary>Writes the form: name, description, section and version note (General), the profile and index values
-        /// (Indexes, when its grid was loaded), and the security, audit and available profiles the other tabs chose. The
+        /// (Indexes, when its grid was loaded), the security, audit and available profiles the other tabs chose, and a new alert. The
         /// arguments are the client's flags of the profile, content and version parts; the values are read from the form.</summary>
         private bool PerformSave(string strProfile, string strContent, string strVersion)
         {
@@ -456,6 +462,13 @@ namespace EvlaVia
                         if (auditId != "")
                             Exec(con, tran, "UPDATE " + table + " SET AUDITID = @p0 WHERE " + key + " = @p1", auditId, FFID);
                     }
+
+                    // a new alert (the Alerts tab loaded with none of the user's, events ticked), stored as New cabinet stores one:
+                    // the subfolders' digit first, then the events; the day of a weekly or monthly one
+                    if (DSProperty.Tables.Contains("Alert") && DSProperty.Tables["Alert"].Rows.Count == 0 && AlertFlags().Any(c => c.Checked))
+                        Exec(con, tran, "EXEC SETEMAILALERT @p0, @p1, NULL, @p2, @p3, @p4, @p5, @p6, @p7", FFID, clsAppSetting.ApplicationSetting.UserID,
+                            txtEmailAlertName.Text, txtUserEmail.Text.Trim(), (chkAlert_Inherit.Checked ? "1" : "0") + string.Concat(AlertFlags().Select(c => c.Checked ? "1" : "0")),
+                            cmbNotifyType.Text, cmbNotifyType.Text == "Weekly" ? cmbDay.Value : cmbNotifyType.Text == "Monthly" ? cmbMonth.Value : "", cmbAlertTime.Text);
 
                     // the profiles a folder offers: the parent's or a user template
                     if (!file && DSProperty.Tables.Contains("Profiles"))
