@@ -214,16 +214,15 @@ namespace EvlaVia
         private void EnableDisableAuditFlags(bool enable)
         {
             chkAuditAll.ClientEnabled = enable;
-            foreach (Control c in AuditFlags()) ((ASPxCheckBox)c).ClientEnabled = enable;
+            foreach (Control c in EventFlags("Audit")) ((ASPxCheckBox)c).ClientEnabled = enable;
         }
-        /// <summary>The audit event check boxes (chkAudit_*), in the order of the AUDITFLG letters 1..28 (as NewCabinet writes them).</summary>
-        ASPxCheckBox[] AuditFlags()
+        /// <summary>The event check boxes chkAudit_* or chkAlert_* (kind Audit or Alert), in the order of the events 2..29, the AUDITFLG and
+        /// ALERTFLG digits after the first (as NewCabinet writes them).</summary>
+        ASPxCheckBox[] EventFlags(string kind)
         {
-            return new[] { chkAudit_View, chkAudit_ImportScan, chkAudit_Copy, chkAudit_Route, chkAudit_Rename, chkAudit_Move, chkAudit_CheckIn,
-                chkAudit_CheckOut, chkAudit_Version, chkAudit_AuditSetting, chkAudit_ProfileChange, chkAudit_SecurityChange, chkAudit_OwnerChange,
-                chkAudit_Delete, chkAudit_Restore, chkAudit_DeleteRecycleBin, chkAudit_Export, chkAudit_Scanned, chkAudit_Overwrite, chkAudit_Print,
-                chkAudit_DocNoteChange, chkAudit_UndoCheckout, chkAudit_Shared, chkAudit_AssignFlag, chkAudit_WFInitiate, chkAudit_WFComplete,
-                chkAudit_WFCancel, chkAudit_SharedSpace };
+            return new[] { "View", "ImportScan", "Copy", "Route", "Rename", "Move", "CheckIn", "CheckOut", "Version", "AuditSetting", "ProfileChange",
+                "SecurityChange", "OwnerChange", "Delete", "Restore", "DeleteRecycleBin", "Export", "Scanned", "Overwrite", "Print", "DocNoteChange",
+                "UndoCheckout", "Shared", "AssignFlag", "WFInitiate", "WFComplete", "WFCancel", "SharedSpace" }.Select(e => (ASPxCheckBox)FindControl("chk" + kind + "_" + e)).ToArray();
         }
         #endregion
 
@@ -262,19 +261,10 @@ namespace EvlaVia
                 Exec(con, null, "DELETE FROM EMAILALERTFREQUENCY WHERE EMAILALERTID = @p0", NotifyId);
             }
         }
-        /// <summary>The alert event check boxes (chkAlert_*), in the order of the ALERTFLG digits 2..29 (as NewCabinet writes them).</summary>
-        ASPxCheckBox[] AlertFlags()
-        {
-            return new[] { chkAlert_View, chkAlert_ImportScan, chkAlert_Copy, chkAlert_Route, chkAlert_Rename, chkAlert_Move, chkAlert_CheckIn,
-                chkAlert_CheckOut, chkAlert_Version, chkAlert_AuditSetting, chkAlert_ProfileChange, chkAlert_SecurityChange, chkAlert_OwnerChange,
-                chkAlert_Delete, chkAlert_Restore, chkAlert_DeleteRecycleBin, chkAlert_Export, chkAlert_Scanned, chkAlert_Overwrite, chkAlert_Print,
-                chkAlert_DocNoteChange, chkAlert_UndoCheckout, chkAlert_Shared, chkAlert_AssignFlag, chkAlert_WFInitiate, chkAlert_WFComplete,
-                chkAlert_WFCancel, chkAlert_SharedSpace };
-        }
         /// <summary>A new alert: no events checked, the user's address, editable.</summary>
         private void ResetEmailAlertFlags()
         {
-            foreach (ASPxCheckBox c in AlertFlags().Concat(new[] { chkAlert_CheckAll, chkAlert_Inherit }))
+            foreach (ASPxCheckBox c in EventFlags("Alert").Concat(new[] { chkAlert_CheckAll, chkAlert_Inherit }))
             {
                 c.Checked = false;
                 c.ClientEnabled = true;
@@ -431,7 +421,7 @@ namespace EvlaVia
                         string auditId = OtherRow["AUDITID"].ToString();
                         if (rdAudit1.Checked)
                         {
-                            string flags = "0" + string.Concat(AuditFlags().Select(c => c.Checked ? "1" : "0"));
+                            string flags = "0" + string.Concat(EventFlags("Audit").Select(c => c.Checked ? "1" : "0"));
                             string name = "";
                             short shown;   // as the form shows the id, as for the security above
                             using (var display = new PropertyDisplay()) shown = display.RadioSelection(auditId, OtherRow["PARENTAUDITID"].ToString(), ref name);
@@ -465,9 +455,9 @@ namespace EvlaVia
 
                     // a new alert (the Alerts tab loaded with none of the user's, events ticked), stored as New cabinet stores one:
                     // the subfolders' digit first, then the events; the day of a weekly or monthly one
-                    if (DSProperty.Tables.Contains("Alert") && DSProperty.Tables["Alert"].Rows.Count == 0 && AlertFlags().Any(c => c.Checked))
+                    if (DSProperty.Tables.Contains("Alert") && DSProperty.Tables["Alert"].Rows.Count == 0 && EventFlags("Alert").Any(c => c.Checked))
                         Exec(con, tran, "EXEC SETEMAILALERT @p0, @p1, NULL, @p2, @p3, @p4, @p5, @p6, @p7", FFID, clsAppSetting.ApplicationSetting.UserID,
-                            txtEmailAlertName.Text, txtUserEmail.Text.Trim(), (chkAlert_Inherit.Checked ? "1" : "0") + string.Concat(AlertFlags().Select(c => c.Checked ? "1" : "0")),
+                            txtEmailAlertName.Text, txtUserEmail.Text.Trim(), (chkAlert_Inherit.Checked ? "1" : "0") + string.Concat(EventFlags("Alert").Select(c => c.Checked ? "1" : "0")),
                             cmbNotifyType.Text, cmbNotifyType.Text == "Weekly" ? cmbDay.Value : cmbNotifyType.Text == "Monthly" ? cmbMonth.Value : "", cmbAlertTime.Text);
 
                     // the profiles a folder offers: the parent's or a user template
