@@ -73,7 +73,7 @@ document.addEventListener('change', function (x) {
   <dx:ASPxPanel ID="ASPxPanel1" runat="server" />
   <dx:ASPxCheckBox ID="chkAuditTemplate" runat="server" Text="Audit Template" />
   <asp:UpdatePanel ID="updCmbAudit" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
-  <dx:ASPxComboBox ID="cmbAudit" runat="server" />
+  <dx:ASPxComboBox ID="cmbAudit" runat="server" ClientSideEvents-SelectedIndexChanged="function(){ __doPostBack('', 'refresh_cmbaudit'); }" />
   <dx:ASPxLabel ID="lblAudit" runat="server" Text="Audit events" />
   <dx:ASPxCheckBox ID="chkAuditAll" runat="server" Text="All" />
   <dx:ASPxCheckBox ID="chk_Blank" runat="server" Text=" " ClientVisible="false" />

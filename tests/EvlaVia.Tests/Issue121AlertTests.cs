@@ -75,8 +75,15 @@ namespace EvlaVia.Tests
                 Post(url, form, "__EVENTARGUMENT", "PerformSave##0##0##0##0", "__Page$rdAudit", "rdAudit1", "chkAudit_Delete", "chkAudit_Delete", "txtName", "Timeless1211", "txtDesc", "");
                 Assert.Equal("00000000000000100000000000000", Sql("SELECT AUDITFLG FROM AUDITTEMPLATE WHERE AUDITTEMPID = (SELECT AUDITID FROM FOLDERSTRUCTURE WHERE FOLDERID = '" + cabinet + "')"));
                 Assert.Equal(new[] { "chkAudit_Delete" }, Ticked(Post(url, Get(url), "__EVENTARGUMENT", "Audit"), "chkAudit"));
+
+                // New cabinet: a template of Delete only, chosen in its list, shows Delete ticked
+                Sql("EXEC NEWAUDITTEMPLATE 'Deletes1211', '', 1, 0, '00000000000000100000000000000', 'UR0001'");
+                string template = Sql("SELECT TEMPLATEID FROM TEMPLATEMASTER WHERE TEMPNAME = 'Deletes1211'").ToString();
+                form = Post("NewCabinet.aspx", Get("NewCabinet.aspx"), "__EVENTARGUMENT", "refresh_cmbaudit", "cmbAudit", template);
+                Assert.Contains("chkAudit_Delete", Ticked(form, "chkAudit"));
+                Assert.DoesNotContain("chkAudit_DeleteRecycleBin", Ticked(form, "chkAudit"));
             }
-            finally { Restore(); }
+            finally { Restore(); Sql("DELETE FROM TEMPLATEMASTER WHERE TEMPNAME = 'Deletes1211'"); }
         }
     }
 }
