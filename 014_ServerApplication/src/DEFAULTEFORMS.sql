@@ -86,8 +86,9 @@ GO
 -- group with its GROUPRIGHT letters when a cabinet is created).
 UPDATE GROUPMASTER SET GROUPRIGHT = 'YYYYYYYYYYYY' WHERE GROUPID = 'GR0001' AND GROUPRIGHT IS NULL
 GO
--- 023 (NewCabinet, clsAudit): the default audit template AT00000000 with the events 015's Server Manager gives it.
+-- 023 (NewCabinet, clsAudit): the default audit template AT00000000 with the name and events 015's Server Manager gives it.
 INSERT INTO AUDITTEMPLATE (AUDITTEMPID, AUDITFLG) VALUES ('AT00000000', '00000010000110111101001000000')
+INSERT INTO TEMPLATEMASTER (TEMPLATEID, TEMPNAME, TEMPDESC, TEMPTYPE, USERTEMPLATE) VALUES ('AT00000000', 'Track Movements', 'Tracks documents movements and deletes', 'AT', 1)
 GO
 -- 023: the everyone group: NewUser puts each new user in it ("blnaddevryonegroup"), a new workflow's initiators
 -- start with it (WFNewWorkflow), Users_Groups and NewGroup keep it from being deleted or listed. Its own rights are

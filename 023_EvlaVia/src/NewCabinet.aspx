@@ -71,7 +71,9 @@ document.addEventListener('change', function (x) {
   <dx:ASPxButton ID="btnSecEdit" runat="server" Text="Edit" AutoPostBack="false" ClientEnabled="false" ClientSideEvents-Click="function(){ var id = gvSecurity.GetRowKey(gvSecurity.GetFocusedRowIndex()); if (id) window.open('AddSecurity.aspx?MODE=E&amp;GUID=' + encodeURIComponent(id), 'AddSecurity'); }" />
   <dx:ASPxButton ID="btnSecAdd" runat="server" Text="Add" AutoPostBack="false" ClientEnabled="false" ClientSideEvents-Click="function(){ window.open('AddSecurity.aspx?MODE=N', 'AddSecurity'); }" />
   <dx:ASPxPanel ID="ASPxPanel1" runat="server" />
-  <dx:ASPxCheckBox ID="chkAuditTemplate" runat="server" Text="Audit Template" />
+  <%-- "Audit Template" cleared: the list hides and the event boxes and "All" (chkAudit*) can be ticked for the cabinet's own
+       events (getAuditflags); set again: auditChecked shows the list and greys the boxes with its template's events --%>
+  <dx:ASPxCheckBox ID="chkAuditTemplate" runat="server" Text="Audit Template" ClientSideEvents-CheckedChanged="function(s){ if (s.GetChecked()) { __doPostBack('', 'auditChecked'); return; } cmbAudit.SetVisible(false); document.querySelectorAll('input[id^=chkAudit]').forEach(function(i){ i.disabled = false; }); }" />
   <asp:UpdatePanel ID="updCmbAudit" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
   <dx:ASPxComboBox ID="cmbAudit" runat="server" ClientSideEvents-SelectedIndexChanged="function(){ __doPostBack('', 'refresh_cmbaudit'); }" />
   <dx:ASPxLabel ID="lblAudit" runat="server" Text="Audit events" />

@@ -24,10 +24,10 @@ namespace EvlaVia.Tests
             string url = "PropertyForm.aspx?FID=" + cabinet;
             form = Post(url, Get(url), "__EVENTARGUMENT", "Audit");
             Assert.Contains("value=\"rdAudit1\" checked", form);
-            // its events changed there (View only) stay its own
-            Post(url, form, "__EVENTARGUMENT", "PerformSave##0##0##0##0", "__Page$rdAudit", "rdAudit1", "chkAudit_View", "chkAudit_View", "txtName", "Audited1182", "txtDesc", "");
+            // its events changed there (Rename only) stay its own
+            Post(url, form, "__EVENTARGUMENT", "PerformSave##0##0##0##0", "__Page$rdAudit", "rdAudit1", "chkAudit_Rename", "chkAudit_Rename", "txtName", "Audited1182", "txtDesc", "");
             Assert.Contains("value=\"rdAudit1\" checked", Post(url, Get(url), "__EVENTARGUMENT", "Audit"));
-            Assert.Equal("01000000000000000000000000000", Sql("SELECT AUDITFLG FROM AUDITTEMPLATE WHERE AUDITTEMPID = (SELECT AUDITID FROM FOLDERSTRUCTURE WHERE FOLDERID = '" + cabinet + "')"));
+            Assert.Equal("00000100000000000000000000000", Sql("SELECT AUDITFLG FROM AUDITTEMPLATE WHERE AUDITTEMPID = (SELECT AUDITID FROM FOLDERSTRUCTURE WHERE FOLDERID = '" + cabinet + "')"));
 
             url = "Rename.aspx?FID=" + WebUtility.UrlEncode(cabinet + "*false*Audited1182");
             Post(url, Get(url), new Dictionary<string, string> { { "txtRename", "Audited1182b" }, { "btnOK", "" } });

@@ -54,6 +54,7 @@ namespace EvlaVia.Tests
                 // Delete alert posts the alert's id; the tab is then ready for a new one
                 form = Post(url, form, "__EVENTARGUMENT", "DelAlerts##" + Field(form, "hdnEmailAlertName"));
                 Assert.Equal(0, (int)Sql("SELECT COUNT(*) FROM EMAILALERTSETTINGS WHERE FILEFOLDERID = '" + cabinet + "'"));
+                Assert.Equal(0, (int)Sql("SELECT COUNT(*) FROM EMAILALERTEVENTS WHERE EMAILALERTID = '" + Field(form, "hdnEmailAlertName") + "'"));   // its queue goes with it (issue 124)
                 Assert.Empty(Ticked(form, "chkAlert"));
             }
             finally { Restore(); }

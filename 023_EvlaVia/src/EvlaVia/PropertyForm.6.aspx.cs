@@ -251,7 +251,7 @@ namespace EvlaVia
             DisplayTab("Alert");
             UpdateTab.Update();
         }
-        /// <summary>Removes the user's alert NotifyId (its settings and frequency rows).</summary>
+        /// <summary>Removes the user's alert NotifyId (its settings, frequency and queued events' rows).</summary>
         private void DeleteAlert(string NotifyId)
         {
             using (var con = new SqlConnection(Common.GetConnStr()))
@@ -259,6 +259,7 @@ namespace EvlaVia
                 con.Open();
                 Exec(con, null, "DELETE FROM EMAILALERTSETTINGS WHERE EMAILALERTID = @p0 AND USERID = @p1", NotifyId, clsAppSetting.ApplicationSetting.UserID);
                 Exec(con, null, "DELETE FROM EMAILALERTFREQUENCY WHERE EMAILALERTID = @p0", NotifyId);
+                Exec(con, null, "DELETE FROM EMAILALERTEVENTS WHERE EMAILALERTID = @p0", NotifyId);
             }
         }
         /// <summary>A new alert: no events checked, the user's address, editable.</summary>
