@@ -3778,7 +3778,8 @@ BEGIN
 END
 GO
 -- A file or folder moved into the folder DESTID (ViewProfile's location change, 056's profile location, and CUT of
--- CUTCOPYPASTE); its modified date is now. The other values are the callers' choices that CUTCOPYPASTE reads.
+-- CUTCOPYPASTE); its modified date is now, and the move goes to the audit trail (as its audit decides). The other
+-- values are the callers' choices that CUTCOPYPASTE reads.
 CREATE PROCEDURE CUTPASTE @FFID VARCHAR(10), @DESTID VARCHAR(10), @UID CHAR(6) = NULL, @DUPLICATE BIT = 0,
     @CREATEVERSION BIT = 0, @VERSIONNOTE NVARCHAR(255) = NULL, @USERPROFILEDECISION CHAR(1) = NULL
 AS
@@ -3797,11 +3798,12 @@ BEGIN
         UPDATE FOLDERSTRUCTURE SET HASCHILD = 0 WHERE FOLDERID = @OLD
             AND NOT EXISTS (SELECT 1 FROM FOLDERSTRUCTURE C WHERE C.FOLDERHEADER = @OLD AND C.FOLDERDELETEFLAG = 'N')
     END
+    EXEC ADDAUDITEVENT @FFID, @UID, 7, 2, NULL, 0   -- the audit trail's Move
 END
 GO
 -- A file or folder pasted into the folder DESTID by UID (023's explorer paste, upload of unprocessed documents, the
 -- REST API). OPERATION CUT moves it (CUTPASTE), COPY copies it (a folder with all below it: new ids, owner UID, the
--- indexes copied). DUPLICATE 1: DUPLICATEFID in DESTID has the same name and USERDECISION says what to do:
+-- indexes copied; the copy goes to the audit trail of the item copied). DUPLICATE 1: DUPLICATEFID in DESTID has the same name and USERDECISION says what to do:
 -- 1 the pasted document becomes a new version of DUPLICATEFID (VERSIONNOTE its note), 2 it overwrites DUPLICATEFID's
 -- content, 3 both are kept (the pasted one under a free name: FILEMAXNAME, for a folder "name (n)"); after 1 or 2 a cut
 -- document itself is gone.
@@ -3932,6 +3934,7 @@ BEGIN
         FROM CONTAINER WHERE FILEID = @OLDID
         INSERT INTO FILEPROPERTIES (FILEID, PROPERTYID, PROPERTYVALUE) SELECT @NEWID, PROPERTYID, PROPERTYVALUE FROM FILEPROPERTIES WHERE FILEID = @OLDID
     END
+    EXEC ADDAUDITEVENT @FFID, @UID, 4, 2, NULL, 0   -- the audit trail's Copy, of the item copied
 END
 GO
 -- The owner of a file or folder (023's ChangeOwner: STATE 0) or a folder's ownership setting (023's Ownership form:

@@ -16,8 +16,9 @@ document.addEventListener('change', function (x) {
   var id = x.target.id || '';
   if (/^chkAudit|^cmbAudit/.test(id)) document.getElementById('blnAuditSettingCheck').value = '1';
   if (/^chkAlert|^txtEmailAlertName|^txtUserEmail|^cbAlertFrequency|^cmbDay|^cmbMonth|^teAlert_at/.test(id)) document.getElementById('blnEmailAlertSettingCheck').value = '1';
-  // The Alerts tab's "All" ticks or clears every event (the subfolders' switch, Inherit, stays as it is).
-  if (id == 'chkAlert_Checkall_I') document.querySelectorAll('input[id^="chkAlert_"]').forEach(function (c) { if (c.id != 'chkAlert_Inherit_I') c.checked = x.target.checked; });
+  // The Audit and Alerts tabs' "All" ticks or clears every event of its tab (Inherit from parent stays as it is).
+  var part = { chkAuditAll_I: 'chkAudit_', chkAlert_Checkall_I: 'chkAlert_' }[id];
+  if (part) document.querySelectorAll('input[id^="' + part + '"]').forEach(function (c) { if (!/_Inherit_I$/.test(c.id)) c.checked = x.target.checked; });
 });
 </script></head>
 <body>

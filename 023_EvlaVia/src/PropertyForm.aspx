@@ -10,7 +10,12 @@
 <head runat="server"><title>Properties</title><link rel="stylesheet" href="css/site.css" />
 <script type="text/javascript">function HideProcessWindow() { } function showMessage(m) { alert(m); } function ClosePropertyPage() { if (parent.GeneralWindow) parent.GeneralWindow.Hide(); }
 // OK and Apply: the profile picked in the Profiles tab (its PROFILEID; 0 when the tab was not opened)
-function PickedProfile() { var r = document.querySelector('#gvProfile input[name=gvProfileDefault]:checked'); return r ? r.value : '0'; }</script></head>
+function PickedProfile() { var r = document.querySelector('#gvProfile input[name=gvProfileDefault]:checked'); return r ? r.value : '0'; }
+// Audit's "Audit All" and Alerts' "Check All" tick or clear every event of their tab (Inherit stays as it is).
+document.addEventListener('change', function (x) {
+  var part = { chkAuditAll_I: 'chkAudit_', chkAlert_CheckAll_I: 'chkAlert_' }[x.target.id];
+  if (part) document.querySelectorAll('input[id^="' + part + '"]').forEach(function (c) { if (!/_Inherit_I$/.test(c.id)) c.checked = x.target.checked; });
+});</script></head>
 <body>
 <form id="form1" runat="server">
   <asp:ScriptManager ID="ScriptManager1" runat="server" EnablePageMethods="true" />
