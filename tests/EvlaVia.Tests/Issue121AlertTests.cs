@@ -17,7 +17,7 @@ namespace EvlaVia.Tests
             Regex.Matches(html, "id=\"(" + prefix + "_\\w+)_I\"[^>]*checked").Cast<Match>().Select(m => m.Groups[1].Value).ToArray();
 
         /// <summary>ADMIN with an address and e-mail alerts on (the Alerts tab offers a new alert), logged in; a new cabinet's id.</summary>
-        string Cabinet(string name, params string[] values)
+        new string Cabinet(string name, params string[] values)
         {
             Sql("UPDATE USERMASTER SET EMAIL = 'admin@corp.org' WHERE USERID = 'UR0001'");
             Sql("UPDATE SERVERSETTINGS SET TAGVAL = 'True' WHERE TAGNAME IN ('ENABLEEMAILALERT', 'CLIENTSIDEALERT')");

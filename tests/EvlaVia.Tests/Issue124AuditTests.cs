@@ -11,15 +11,6 @@ namespace EvlaVia.Tests
     {
         public Issue124AuditTests(SiteFixture site) : base(site, redirect: false, hidden: true) { }
 
-        /// <summary>A cabinet made by New cabinet's Finish with these fields, its files inheriting its audit; its id.</summary>
-        string Cabinet(string name, params string[] values)
-        {
-            var post = new Dictionary<string, string> { { "txtCabName", name }, { "cbAlertFrequency", "Daily" }, { "chkAudit_Inherit", "chkAudit_Inherit" }, { "__EVENTARGUMENT", "Finish" } };
-            for (int i = 0; i < values.Length; i += 2) post[values[i]] = values[i + 1];
-            Post("NewCabinet.aspx", Get("NewCabinet.aspx"), post);
-            return Sql("SELECT FOLDERID FROM FOLDERSTRUCTURE WHERE FOLDERNAME = '" + name + "'").ToString();
-        }
-
         /// <summary>The first and last event recorded on ID, and how many.</summary>
         string Events(string id) => Sql("SELECT CONVERT(VARCHAR(5), MIN(EVENT)) + ',' + CONVERT(VARCHAR(5), MAX(EVENT)) + ',' + CONVERT(VARCHAR(5), COUNT(*)) FROM AUDITEVENT WHERE FILEID = '" + id + "'").ToString();
 

@@ -1,4 +1,3 @@
-using System.Collections.Generic;
 using Xunit;
 
 namespace EvlaVia.Tests
@@ -9,15 +8,6 @@ namespace EvlaVia.Tests
     public class Issue127AuditTests : SitePage
     {
         public Issue127AuditTests(SiteFixture site) : base(site, redirect: false, hidden: true) { }
-
-        /// <summary>A cabinet made by New cabinet's Finish with these fields, its files inheriting its audit; its id.</summary>
-        string Cabinet(string name, params string[] values)
-        {
-            var post = new Dictionary<string, string> { { "txtCabName", name }, { "cbAlertFrequency", "Daily" }, { "chkAudit_Inherit", "chkAudit_Inherit" }, { "__EVENTARGUMENT", "Finish" } };
-            for (int i = 0; i < values.Length; i += 2) post[values[i]] = values[i + 1];
-            Post("NewCabinet.aspx", Get("NewCabinet.aspx"), post);
-            return Sql("SELECT FOLDERID FROM FOLDERSTRUCTURE WHERE FOLDERNAME = '" + name + "'").ToString();
-        }
 
         /// <summary>Main's Paste of the file, cut or copied (OP) from folder FROM, into folder TO; the events recorded on the file.</summary>
         string Paste(string main, string op, string file, string from, string to)

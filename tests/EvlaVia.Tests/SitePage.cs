@@ -82,6 +82,14 @@ namespace EvlaVia.Tests
         protected HttpResponseMessage Login(string user = "ADMIN", string password = SiteFixture.AdminPassword) =>
             Send("Default.aspx", Get("Default.aspx"), "txtUserName", user, "txtPassword", password, "btnLogin", "Login");
 
+        /// <summary>A cabinet made by New cabinet's Finish with these fields, its files inheriting its audit; its id.</summary>
+        protected string Cabinet(string name, params string[] values)
+        {
+            var post = Pairs(new[] { "txtCabName", name, "cbAlertFrequency", "Daily", "chkAudit_Inherit", "chkAudit_Inherit", "__EVENTARGUMENT", "Finish" }.Concat(values).ToArray());
+            Post("NewCabinet.aspx", Get("NewCabinet.aspx"), post);
+            return Sql("SELECT FOLDERID FROM FOLDERSTRUCTURE WHERE FOLDERNAME = '" + name + "'").ToString();
+        }
+
         /// <summary>ADMIN logged in, the explorer opened (it opens the libraries' connections, as the program does).</summary>
         protected string LoginToExplorer() { Login(); return Get("Main.aspx"); }
 
