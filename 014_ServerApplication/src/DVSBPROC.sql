@@ -3803,10 +3803,10 @@ END
 GO
 -- A file or folder pasted into the folder DESTID by UID (023's explorer paste, upload of unprocessed documents, the
 -- REST API). OPERATION CUT moves it (CUTPASTE), COPY copies it (a folder with all below it: new ids, owner UID, the
--- indexes copied; the copy goes to the audit trail of the item copied). DUPLICATE 1: DUPLICATEFID in DESTID has the same name and USERDECISION says what to do:
--- 1 the pasted document becomes a new version of DUPLICATEFID (VERSIONNOTE its note), 2 it overwrites DUPLICATEFID's
--- content, 3 both are kept (the pasted one under a free name: FILEMAXNAME, for a folder "name (n)"); after 1 or 2 a cut
--- document itself is gone.
+-- indexes copied; the copy goes to the audit trail of the item copied). DUPLICATE 1: DUPLICATEFID in DESTID has the
+-- same name and USERDECISION says what to do: 1 the pasted document becomes a new version of DUPLICATEFID
+-- (VERSIONNOTE its note), 2 it overwrites DUPLICATEFID's content, 3 both are kept (the pasted one under a free name:
+-- FILEMAXNAME, for a folder "name (n)"); after 1 or 2 a cut document itself is gone.
 CREATE PROCEDURE CUTCOPYPASTE @FFID VARCHAR(10), @OPERATION VARCHAR(10), @DESTID VARCHAR(10), @UID CHAR(6),
     @DUPLICATE BIT = 0, @USERDECISION INT = 0, @VERSIONNOTE NVARCHAR(255) = NULL, @DUPLICATEFID VARCHAR(10) = NULL
 AS
