@@ -157,7 +157,7 @@ namespace WebManager
                             break;
                         }
                     }
-                    ConnectionString = strconn;
+                    ConnectionString = strconn == "" ? strcoString : strconn;
                     objDB = new DBOperation.clsSQLDBOperation(ConnectionString);
                     #endregion
 
@@ -197,6 +197,8 @@ namespace WebManager
             {
                 strConnectMode = Program.ConnMode.Disconnect;
                 blnScoketSuccess = false;
+                if (clientSocket != null)
+                    clientSocket.Close();
 
             }
         }
@@ -392,7 +394,7 @@ namespace WebManager
             {
 
                 int bytesRec = clientSocket.Receive(rcv, rcv.Length, SocketFlags.None);
-                strRcvMsg = System.Text.Encoding.ASCII.GetString(rcv);
+                strRcvMsg = System.Text.Encoding.ASCII.GetString(rcv, 0, bytesRec);
                 strRcvMsg = strRcvMsg.Trim();
                 // The first part indicates the Command code. 
                 // The second part indicates the server message from the position 5 to end of the message.
@@ -617,7 +619,7 @@ namespace WebManager
                 arrValues.Add(fileId);
                 //USERID
                 arrColumns.Add("USERID");
-                arrValues.Add("UR0001");
+                arrValues.Add(strUserId);
                 //EVENT
                 arrColumns.Add("EVENT");
                 arrValues.Add(Convert.ToInt32(ev));

@@ -205,5 +205,19 @@ namespace WebManager.Tests
             f.Close();
             Assert.False(Listening(fx.SitePort));
         }
+
+        [Fact]
+        public void A_connection_string_without_a_password_is_used_as_configured()
+        {
+            fx.WriteConfig(true);
+            string config = Path.Combine(fx.AppDir, "Web.config"), conn = fx.ConnectionString.Replace(";Password=x", "");
+            File.WriteAllText(config, System.Text.RegularExpressions.Regex.Replace(File.ReadAllText(config), "(name=\"ConnStr\"[^>]*connectionString=\")[^\"]*", "${1}" + conn));
+            var key = Registry.LocalMachine.CreateSubKey(@"Software\Melranex\DVWeb");
+            object remPass = key.GetValue("RemPass");
+            key.SetValue("RemPass", "False");
+            try { using (var b = new Boxes()) { b.On("frmLogin", f => { }); Main(); } }
+            finally { if (remPass == null) key.DeleteValue("RemPass", false); else key.SetValue("RemPass", remPass); fx.WriteConfig(true); }
+            Assert.Equal(conn, R.Static("ConnectionString"));
+        }
     }
 }
