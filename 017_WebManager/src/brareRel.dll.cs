@@ -76,7 +76,8 @@ namespace WebManager
                 {
                     Program.WriteLog(ex.ToString());
                 }
-                ServerManager serverManager = new ServerManager();
+                using (ServerManager serverManager = new ServerManager())
+                {
                 bool poolExists = false;
                 try
                 {
@@ -110,16 +111,19 @@ namespace WebManager
                     }
                     try
                     {
-                        FileStream configFile = new FileStream(Program.appPath + "\\Web.config", FileMode.Create);
-                        Stream manifestResourceStream = Assembly.GetExecutingAssembly().GetManifestResourceStream("WebManager.Web.config");
-                        ReadWriteStream(manifestResourceStream, configFile);
-                        manifestResourceStream.Close();
-                        configFile.Close();
+                        using (FileStream configFile = new FileStream(Program.appPath + "\\Web.config", FileMode.Create))
+                        {
+                            Stream manifestResourceStream = Assembly.GetExecutingAssembly().GetManifestResourceStream("WebManager.Web.config");
+                            ReadWriteStream(manifestResourceStream, configFile);
+                            manifestResourceStream.Close();
+                            configFile.Close();
+                        }
                     }
                     catch (Exception ex4)
                     {
                         Program.WriteLog("Exception while copy Web.config file to " + Program.appPath + " during setup");
                         Program.WriteLog(ex4.ToString());
+                        DeletePartialConfig();
                     }
                     frmInstaller installerForm = new frmInstaller();
                     if (!installerForm.LoadInfo())
@@ -142,6 +146,7 @@ namespace WebManager
                         installerForm.BringToFront();
                         installerForm.TopMost = true;
                         installerForm.ShowDialog(ownerForm);
+                        ownerForm.Close();
                     }
                     else
                     {
@@ -176,6 +181,7 @@ namespace WebManager
                             successForm.BringToFront();
                             successForm.TopMost = true;
                             successForm.ShowDialog(successOwner);
+                            successOwner.Close();
                             break;
                         }
                     }
@@ -198,18 +204,22 @@ namespace WebManager
                         if (!File.Exists(Program.appPath + "\\Web.config"))
                         {
                             Program.WriteLog("Application pool exist but Melranex could not find Web.config file in " + Program.appPath);
-                            FileStream configFile2 = new FileStream(Program.appPath + "\\Web.config", FileMode.Create);
-                            Stream manifestResourceStream2 = Assembly.GetExecutingAssembly().GetManifestResourceStream("WebManager.Web.config");
-                            ReadWriteStream(manifestResourceStream2, configFile2);
-                            manifestResourceStream2.Close();
-                            configFile2.Close();
+                            using (FileStream configFile2 = new FileStream(Program.appPath + "\\Web.config", FileMode.Create))
+                            {
+                                Stream manifestResourceStream2 = Assembly.GetExecutingAssembly().GetManifestResourceStream("WebManager.Web.config");
+                                ReadWriteStream(manifestResourceStream2, configFile2);
+                                manifestResourceStream2.Close();
+                                configFile2.Close();
+                            }
                         }
                     }
                     catch (Exception ex5)
                     {
                         Program.WriteLog("Error while replace Web.config file in " + Program.appPath);
                         Program.WriteLog(ex5.ToString());
+                        DeletePartialConfig();
                     }
+                }
                 }
                 stateSaver.Add("APPATH", Program.appPath);
                 AddProgramFiles();
@@ -256,6 +266,7 @@ namespace WebManager
                         Program.WriteLog("Error while remove the Application Pool from existing application. " + ex2.ToString());
                     }
                     serverManager.CommitChanges();
+                    serverManager.Dispose();
                 }
                 else if (status == "NEW")
                 {
@@ -286,6 +297,7 @@ namespace WebManager
                         Program.WriteLog("Error while remove the Application Pool from Melranex website. " + ex4.ToString());
                     }
                     serverManager2.CommitChanges();
+                    serverManager2.Dispose();
                 }
                 try
                 {
@@ -444,6 +456,22 @@ namespace WebManager
                 {
                     writeStream.Write(buffer, 0, bytesRead);
                     bytesRead = readStream.Read(buffer, 0, bufferSize);
+                }
+            }
+            catch (Exception ex)
+            {
+                Program.WriteLog(ex.ToString());
+                throw;
+            }
+        }
+
+        private void DeletePartialConfig()
+        {
+            try
+            {
+                if (File.Exists(Program.appPath + "\\Web.config"))
+                {
+                    File.Delete(Program.appPath + "\\Web.config");
                 }
             }
             catch (Exception ex)
