@@ -312,7 +312,7 @@ namespace WebManager
                 if (rgNewSite.SelectedIndex ==0)
                 {
                     webSite = "EvlaVia";
-                    if (siteList.Contains(webSite))
+                    if (siteList.Contains(webSite.ToUpper()))
                     {
                          XtraMessageBox.Show(this, INIT.msg4, INIT.msgHeader, MessageBoxButtons.OK, MessageBoxIcon.Error);
                          return;
@@ -352,6 +352,9 @@ namespace WebManager
                         strSelectedSite = this.txtUrl.Text.ToString();
                         mgr = new ServerManager();
                         this.webSite = this.cmbExistingSite.Text.ToString();
+                        string baseUrl = this.txtUrl.Text.ToString();
+                        int hostEnd = baseUrl.IndexOf("/", baseUrl.IndexOf("//") + 2);
+                        if (hostEnd < 0) { hostEnd = baseUrl.Length; }
                         foreach (Site site in mgr.Sites)
                         {
                             if (site.Name.ToUpper() == this.cmbExistingSite.Text.ToString().ToUpper())
@@ -362,17 +365,18 @@ namespace WebManager
                                     {
                                         strPort = binding.EndPoint.Port.ToString();
                                         strProtocol = binding.Protocol.ToString();
-                                        // The port is appended only when it is not the default for
-                                        // the binding's scheme (80 for http, 443 for https). Every
-                                        // qualifying binding of the chosen site appends its own
-                                        // port.
+                                        if (strProtocol == "http" || strProtocol == "https") { strSelectedSite = baseUrl; }
+                                        // The port is inserted after the host only when it is not the
+                                        // default for the binding's scheme (80 for http, 443 for
+                                        // https). The last http/https binding of the chosen site, the
+                                        // one txtUrl was built from, determines the port.
                                         if (strPort.ToString() != "80" && strProtocol == "http")
                                         {
-                                            strSelectedSite = strSelectedSite + ":" + strPort.ToString();
+                                            strSelectedSite = baseUrl.Insert(hostEnd, ":" + strPort.ToString());
                                         }
                                         else if (strPort != "443" && strProtocol == "https")
                                         {
-                                            strSelectedSite = strSelectedSite + ":" + strPort.ToString();
+                                            strSelectedSite = baseUrl.Insert(hostEnd, ":" + strPort.ToString());
                                         }
                                     }
                                 }
@@ -380,6 +384,7 @@ namespace WebManager
                         }
                         ReadWriteWebconfig();
                         addApplicationPool();
+                        mgr = new ServerManager();
                         // The virtual path is "/" plus the application name, e.g. "/Docs", mapped
                         // to Program.appPath under the chosen site.
                         Microsoft.Web.Administration.Application newMelranexSite = mgr.Sites[this.cmbExistingSite.Text.ToString()].Applications.Add("/" + this.txtApplicationName.Text.Trim(), Program.appPath);
@@ -389,14 +394,15 @@ namespace WebManager
                     catch (Exception ex)
                     {
                         // Only the duplicate-path message is matched by its exact text and shown
-                        // to the user. Any other exception in this block is caught here, and setup
-                        // continues with the steps below.
+                        // to the user. Any other exception in this block is passed on to the outer
+                        // catch, so setup does not continue with the steps below.
                         if (ex.Message.ToString() == "The specified path already exists.")
                         {
                             XtraMessageBox.Show(this, INIT.msg5, INIT.msgHeader, MessageBoxButtons.OK, MessageBoxIcon.Error);
                             Program.WriteLog("The specified path already exists.");
                             return;
                         }
+                        throw;
                     }
                 }
                 // These steps run for both the new-site and existing-site paths, and only after
@@ -532,7 +538,7 @@ namespace WebManager
                 }
                 store.Close();
                 // The CRTFILE bytes are written to disk because CreateFromCertFile takes a path.
-                // If the query returns no row, Rows[0] throws, and the empty catch ends the method
+                // If the query returns no row, Rows[0] throws, and the catch logs and ends the method
                 // without adding this certificate.
                 Byte[] data = (Byte[])Program.objDB.cmdDataTable("SELECT CRID, USERID,CRTNO, CRTFILE,PFXFILE,PASSWORD,EXPIRY,COMMONNAME,EMAIL_ADD,DOTKEY FROM CERTIFICATES WHERE USERID='UR0000' AND STATUS=0 ").Rows[0]["CRTFILE"];
                 System.IO.File.WriteAllBytes(System.Windows.Forms.Application.StartupPath + "\\DVCERTS\\CoCA.crt", data);
@@ -547,7 +553,7 @@ namespace WebManager
                 }
                 store.Close();
             }
-            catch (Exception) { }
+            catch (Exception ex) { Program.WriteLog("Error while installing certificates"); Program.WriteLog(ex.ToString()); }
         }
 
         /// <summary>
@@ -634,12 +640,12 @@ namespace WebManager
                     Program.objDB.storeProcedureNonQuery("UPDATESERVERSETTINGS", alParamName, alParamVal);
                 }
                 // The connection opened above is closed and disposed here on success. On an
-                // exception the catch only logs.
+                // exception the catch logs and disposes it.
                 Program.objDB.closeConnection();
                 Program.objDB.Dispose();
             }
 
-            catch (Exception ex) { Program.WriteLog("Error while read-write configuration file" + ex.ToString()); }
+            catch (Exception ex) { Program.WriteLog("Error while read-write configuration file" + ex.ToString()); if (Program.objDB != null) { Program.objDB.Dispose(); } }
 
         }
 
