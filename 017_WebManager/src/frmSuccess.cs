@@ -47,6 +47,7 @@ namespace WebManager
         /// </summary>
         private void hyperLinkPublic_OpenLink(object sender, DevExpress.XtraEditors.Controls.OpenLinkEventArgs e)
         {
+            e.Handled = true;
             Process p = new Process
             {
                 StartInfo =
@@ -203,6 +204,7 @@ namespace WebManager
             this.Name = "frmSuccess";
             this.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen;
             this.Text = "Installation completed";
+            this.Load += new System.EventHandler(this.frmSuccess_Load);
             ((System.ComponentModel.ISupportInitialize)(this.pnlMain)).EndInit();
             this.pnlMain.ResumeLayout(false);
             this.pnlMain.PerformLayout();
