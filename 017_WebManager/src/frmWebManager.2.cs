@@ -384,7 +384,7 @@ namespace WebManager
                 dt.Rows.Add(row);
                 row = dt.NewRow();
                 row["COUNTRY"] = "Russia";
-                row["CODE"] = "ro-RO";
+                row["CODE"] = "ru-RU";
                 dt.Rows.Add(row);
                 row = dt.NewRow();
                 row["COUNTRY"] = "Saudi Arabia";
@@ -517,8 +517,7 @@ namespace WebManager
                     row = dtrtList.NewRow();
                     row["FFID"] = ds.Tables[0].Rows[i]["FFID"];
                     // An FFID starting with "FL" is treated as a file, and anything else as a
-                    // folder. Only the file branch copies EXPIREDT and USERNAME, so folder rows
-                    // leave both as DBNull in the grid.
+                    // folder. Both branches copy EXPIREDT and USERNAME.
                     if (ds.Tables[0].Rows[i]["FFID"].ToString().StartsWith("FL"))
                     {
                         row["FFNAME"] = ds.Tables[0].Rows[i]["FILENAME"];
@@ -545,6 +544,8 @@ namespace WebManager
                     else
                     {
                         row["FFNAME"] = ds.Tables[0].Rows[i]["FOLDERNAME"];
+                        row["EXPIREDT"] = ds.Tables[0].Rows[i]["EXPIREDT"];
+                        row["USERNAME"] = ds.Tables[0].Rows[i]["USERNAME"];
                         // Folders have no size, so the SIZE cell is set to an empty string rather
                         // than left as DBNull.
                         row["SIZE"] = "";
@@ -729,6 +730,7 @@ namespace WebManager
                 if (gvWeb.GetFocusedRowCellValue("Status").ToString() == WebManager.Properties.Resources.ServiceStatus_Stopped) return;
                 // A fresh ServerManager is opened on every click, so the pool and site lists
                 // reflect the current IIS configuration.
+                if (mgr != null) mgr.Dispose();
                 mgr = new ServerManager();
                 int selectedRow = gvWeb.FocusedRowHandle;
 

@@ -219,5 +219,20 @@ namespace WebManager.Tests
             finally { if (remPass == null) key.DeleteValue("RemPass", false); else key.SetValue("RemPass", remPass); fx.WriteConfig(true); }
             Assert.Equal(conn, R.Static("ConnectionString"));
         }
+
+        [Fact]
+        public void A_folder_share_shows_its_user_and_expiry()
+        {
+            fx.Exec("INSERT INTO SHARELINK (TOKENID, FFID, USERID, SETPWD, EXPIREDT) VALUES ('TOKEN2', 'FD00000001', 'UR0002', 0, @p0)", DateTime.Today.AddDays(3));
+            var f = Open();
+            try
+            {
+                R.Call(f, "getShares");
+                var row = ((System.Data.DataTable)R.Get<DevExpress.XtraGrid.GridControl>(f, "gdShare").DataSource).Select("TOKENID='TOKEN2'")[0];
+                Assert.Equal("CLERK", row["USERNAME"]);
+                Assert.Equal(DateTime.Today.AddDays(3), row["EXPIREDT"]);
+            }
+            finally { f.Close(); fx.Exec("DELETE FROM SHARELINK WHERE TOKENID='TOKEN2'"); }
+        }
     }
 }
