@@ -40,6 +40,10 @@ namespace WebManager
                 }
                 // A fresh ServerManager is opened on every click so the pool and site states are
                 // read as they are now, not as they were at form load.
+                if (mgr != null)
+                {
+                    mgr.Dispose();
+                }
                 mgr = new Microsoft.Web.Administration.ServerManager();
                 
                 int focusrow = gvWeb.FocusedRowHandle;
@@ -104,6 +108,10 @@ namespace WebManager
         {
             try
             {
+                if (mgr != null)
+                {
+                    mgr.Dispose();
+                }
                 mgr = new Microsoft.Web.Administration.ServerManager();
                 
                 int focusrow = gvWeb.FocusedRowHandle;
@@ -119,6 +127,7 @@ namespace WebManager
                                 if (getServiceStatus("MelranexAppPool").ToUpper() == "STARTED")
                                 {
                                     pool.Stop();
+                                    SpinWait.SpinUntil(() => getServiceStatus("MelranexAppPool").ToUpper() != "STOPPING");
                                 }
                                 if (getServiceStatus("MelranexAppPool").ToUpper() == "STOPPED")
                                 {
@@ -273,10 +282,12 @@ namespace WebManager
                             Program.objDB = new DBOperation.clsSQLDBOperation(sql_connection_string);
                             if (Program.objDB.blnConOpen == false)
                             {
-                                frmSQLconnect frm = new frmSQLconnect();                              
-                                if (frm.ShowDialog() != DialogResult.OK)
-                                {                                    
-                                    return;
+                                using (frmSQLconnect frm = new frmSQLconnect())
+                                {
+                                    if (frm.ShowDialog() != DialogResult.OK)
+                                    {                                    
+                                        return;
+                                    }
                                 }
                             }
                             else
