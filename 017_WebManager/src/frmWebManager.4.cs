@@ -123,10 +123,13 @@ namespace WebManager
                         if (File.Exists(Program.appPath + "\\images\\Background.xml"))
                         {   
                             XmlDataDocument datadoc = new XmlDataDocument();
-                            System.IO.FileStream fsReadXml = new System.IO.FileStream(Program.appPath + "\\images\\Background.xml", System.IO.FileMode.Open, System.IO.FileAccess.Read);
-                            datadoc.Load(fsReadXml);
-                            string htmlvalues = datadoc.GetElementsByTagName("Color").Item(0).InnerText.Trim();
-                            fsReadXml.Close();
+                            string htmlvalues;
+                            using (System.IO.FileStream fsReadXml = new System.IO.FileStream(Program.appPath + "\\images\\Background.xml", System.IO.FileMode.Open, System.IO.FileAccess.Read))
+                            {
+                                datadoc.Load(fsReadXml);
+                                htmlvalues = datadoc.GetElementsByTagName("Color").Item(0).InnerText.Trim();
+                                fsReadXml.Close();
+                            }
                             // FromHtml throws on text it cannot parse. The exception is logged,
                             // and the remaining IMAGES steps and the shared-link colour are then
                             // skipped.
@@ -436,8 +439,8 @@ namespace WebManager
                 if (open.ShowDialog() == DialogResult.OK)
                 {
                     // The image is stretched to exactly 130x40 without keeping its aspect ratio.
-                    Image myimage = Image.FromFile(open.FileName);
-                    peLogo.Image = ResizeImage(myimage, new Size(130, 40));
+                    using (Image myimage = Image.FromFile(open.FileName))
+                        peLogo.Image = ResizeImage(myimage, new Size(130, 40));
                     setImage();
                 }
             }
@@ -474,7 +477,7 @@ namespace WebManager
                 }
                 try
                 {
-                    FileStream fs = new FileStream(Program.appPath + "\\images\\logo.png", System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite);
+                    FileStream fs = new FileStream(Program.appPath + "\\images\\logo.png", System.IO.FileMode.Create, System.IO.FileAccess.ReadWrite);
                     byte[] imageBytes = ms.ToArray();
                     fs.Write(imageBytes, 0, imageBytes.Length);
                     fs.Close();
@@ -483,7 +486,7 @@ namespace WebManager
 
                 try
                 {
-                    FileStream fs = new FileStream(Program.appPath + "\\images\\task\\tm_logo.png", System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite);
+                    FileStream fs = new FileStream(Program.appPath + "\\images\\task\\tm_logo.png", System.IO.FileMode.Create, System.IO.FileAccess.ReadWrite);
                     byte[] imageBytes = ms.ToArray();
                     fs.Write(imageBytes, 0, imageBytes.Length);
                     fs.Close();
@@ -539,7 +542,7 @@ namespace WebManager
                     catch (Exception ex) { Program.WriteLog(ex.ToString()); }
                 }
 
-                FileStream fs = new FileStream(Program.appPath + "\\images\\logo.png", System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite);
+                FileStream fs = new FileStream(Program.appPath + "\\images\\logo.png", System.IO.FileMode.Create, System.IO.FileAccess.ReadWrite);
                 byte[] imageBytes = ms.ToArray();
                 fs.Write(imageBytes, 0, imageBytes.Length);
                 fs.Close();
@@ -689,9 +692,9 @@ namespace WebManager
                 open.Filter = "Image Files(*.ico)|*.ico";
                 if (open.ShowDialog() == DialogResult.OK)
                 {
-                    Image myimage = Image.FromFile(open.FileName);
+                    using (Image myimage = Image.FromFile(open.FileName))
                     // The icon is scaled to 16x16, then saved as PNG bytes into favicon.ico.
-                    peFavIcon.Image = ResizeImage(myimage, new Size(16,16));
+                        peFavIcon.Image = ResizeImage(myimage, new Size(16,16));
                     setFavIcon();
                 }
             }
@@ -721,7 +724,7 @@ namespace WebManager
 
                 try
                 {
-                    FileStream fs = new FileStream(Program.appPath + "\\images\\favicon.ico", System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite);
+                    FileStream fs = new FileStream(Program.appPath + "\\images\\favicon.ico", System.IO.FileMode.Create, System.IO.FileAccess.ReadWrite);
                     byte[] imageBytes = ms.ToArray();
                     fs.Write(imageBytes, 0, imageBytes.Length);
                     fs.Close();
