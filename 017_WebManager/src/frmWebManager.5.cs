@@ -32,7 +32,7 @@ namespace WebManager
                 };
                 if (fileOpenDialog.ShowDialog() == System.Windows.Forms.DialogResult.OK)
                 {
-                    System.Drawing.Image img = System.Drawing.Image.FromFile(fileOpenDialog.FileName);
+                    using (System.Drawing.Image img = System.Drawing.Image.FromFile(fileOpenDialog.FileName))
                     switch (((System.Windows.Forms.Control)sender).Tag.ToString())
                     {
                         case "LOGO":
@@ -83,7 +83,7 @@ namespace WebManager
                             MemoryStream imgFile = new MemoryStream();
                             imgFile.SetLength(fs.Length);
                             fs.Read(imgFile.GetBuffer(), 0, (int)(fs.Length));
-                            imgLogo = System.Drawing.Image.FromStream(imgFile);
+                            using (System.Drawing.Image src = System.Drawing.Image.FromStream(imgFile)) imgLogo = new System.Drawing.Bitmap(src);
                             imgFile.Close();
                             fs.Close();
                         }
@@ -102,7 +102,7 @@ namespace WebManager
                             MemoryStream imgFile = new MemoryStream();
                             imgFile.SetLength(fs.Length);
                             fs.Read(imgFile.GetBuffer(), 0, (int)(fs.Length));
-                            imgLogo = System.Drawing.Image.FromStream(imgFile);
+                            using (System.Drawing.Image src = System.Drawing.Image.FromStream(imgFile)) imgLogo = new System.Drawing.Bitmap(src);
                             imgFile.Close();
                             fs.Close();
                         }
@@ -119,7 +119,7 @@ namespace WebManager
                             MemoryStream imgFile = new MemoryStream();
                             imgFile.SetLength(fs.Length);
                             fs.Read(imgFile.GetBuffer(), 0, (int)(fs.Length));
-                            imgLogo = System.Drawing.Image.FromStream(imgFile);
+                            using (System.Drawing.Image src = System.Drawing.Image.FromStream(imgFile)) imgLogo = new System.Drawing.Bitmap(src);
                             imgFile.Close();
                             fs.Close();
                         }
@@ -196,7 +196,9 @@ namespace WebManager
                     System.Drawing.Image img = System.Drawing.Image.FromFile(fileOpenDialog.FileName);
 
                     // The login-form image is stored at 339x264.
-                    img = ResizeImage(img, new Size(339, 264));
+                    System.Drawing.Image src = img;
+                    img = ResizeImage(src, new Size(339, 264));
+                    src.Dispose();
                     MemoryStream ms = new MemoryStream();
                     img.Save(ms, System.Drawing.Imaging.ImageFormat.Png);
 
@@ -567,6 +569,7 @@ namespace WebManager
                 short BitMapHeight = (short)(objBM.Height * scaleFactor);
                 // The image is drawn one pixel in from the top-left corner of the group.
                 e.Graphics.DrawImage(objBM, new Rectangle(1, 1, BitMapWidth, BitMapHeight));
+                objBM.Dispose();
             }
             catch (Exception Ex)
             {
@@ -592,6 +595,11 @@ namespace WebManager
                 if (clrPicker.Text == "Black")
                 {
                     HexValue = "000000";
+                }
+                else if (System.Drawing.Color.FromName(clrPicker.Text).IsKnownColor)
+                {
+                    System.Drawing.Color named = System.Drawing.Color.FromName(clrPicker.Text);
+                    HexValue = String.Format("{0:X2}{1:X2}{2:X2}", named.R, named.G, named.B);
                 }
                 else
                 {
@@ -634,6 +642,11 @@ namespace WebManager
                 if (clrPickerSharedLink.Text == "Black")
                 {
                     HexValue = "000000";
+                }
+                else if (System.Drawing.Color.FromName(clrPickerSharedLink.Text).IsKnownColor)
+                {
+                    System.Drawing.Color named = System.Drawing.Color.FromName(clrPickerSharedLink.Text);
+                    HexValue = String.Format("{0:X2}{1:X2}{2:X2}", named.R, named.G, named.B);
                 }
                 else
                 {

@@ -234,5 +234,17 @@ namespace WebManager.Tests
             }
             finally { f.Close(); fx.Exec("DELETE FROM SHARELINK WHERE TOKENID='TOKEN2'"); }
         }
+
+        [Fact]
+        public void A_named_login_background_colour_is_saved()
+        {
+            string xml = Path.Combine(Directory.CreateDirectory(Path.Combine(fx.AppDir, "images")).FullName, "Background.xml");
+            File.Delete(xml);
+            var f = Open();
+            R.Get<DevExpress.XtraEditors.ColorPickEdit>(f, "clrPicker").Text = "Red";
+            R.Call(f, "btnLoginBackground_Click", f, EventArgs.Empty);
+            f.Close();
+            Assert.Contains("<Color>#FF0000</Color>", File.ReadAllText(xml));
+        }
     }
 }
