@@ -508,18 +508,19 @@ namespace WebManager
         /// <summary>
         /// Returns the IIS state name of the website or the application pool. Names are compared
         /// without regard to case. Returns "" when the name matches neither of those two, when no
-        /// such site or pool exists, or on an error. Each call creates a new ServerManager and
-        /// stores it in mgr.
+        /// such site or pool exists, or on an error. Each call reads through its own ServerManager
+        /// and disposes it; mgr, which the Start/Stop/Restart handlers are still using, is left alone.
         /// </summary>
         public string getServiceStatus(string ServiceName)
         {
             try
             {
 
-                mgr = new ServerManager();
+                using (ServerManager sm = new ServerManager())
+                {
                 if (ServiceName.ToUpper() == Program.WebSiteName.ToUpper())
                 {
-                    foreach (Microsoft.Web.Administration.Site site1 in mgr.Sites)
+                    foreach (Microsoft.Web.Administration.Site site1 in sm.Sites)
                     {
                         if (site1.Name.ToUpper() == ServiceName.ToUpper())
                         {
@@ -531,7 +532,7 @@ namespace WebManager
                 }
                 else if (ServiceName.ToUpper() == "MelranexAppPool".ToUpper())
                 {
-                    foreach (ApplicationPool apppool in mgr.ApplicationPools)
+                    foreach (ApplicationPool apppool in sm.ApplicationPools)
                     {
                         if (apppool.Name.ToUpper() == ServiceName.ToUpper())
                         {
@@ -542,6 +543,7 @@ namespace WebManager
 
                 }
                 return "";
+                }
             }
             catch (Exception ex)
             {
@@ -582,6 +584,7 @@ namespace WebManager
         {
             try
             {
+                if (mgr != null) mgr.Dispose();
                 mgr = new ServerManager();
                 foreach (Microsoft.Web.Administration.Site site1 in mgr.Sites)
                 {
@@ -594,9 +597,9 @@ namespace WebManager
                     }
                 }
             }
-            catch (Exception)
+            catch (Exception ex)
             {
-
+                Program.WriteLog(ex.ToString());
             }
         }
 
@@ -609,6 +612,7 @@ namespace WebManager
                 DataColumn[] cols = { new DataColumn("Site Name", System.Type.GetType("System.String")),
                                               new DataColumn("Port", System.Type.GetType("System.String"))};
                 dtWeb.Columns.AddRange(cols);
+                if (mgr != null) mgr.Dispose();
                 mgr = new ServerManager();
                 foreach (Microsoft.Web.Administration.Site site1 in mgr.Sites)
                 {
