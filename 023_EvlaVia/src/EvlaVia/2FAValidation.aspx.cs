@@ -121,12 +121,13 @@ namespace EvlaVia
             return value == null ? null : value.Replace("'", "''");
         }
 
-        [WebMethod]
+        [WebMethod(EnableSession = true)]
         public static string VerifyOTP(string otp, string token)
         {
+            clsSQLDBOperation objSQL = null;
             try
             {
-                clsSQLDBOperation objSQL = new clsSQLDBOperation(Common.GetConnStr());
+                objSQL = new clsSQLDBOperation(Common.GetConnStr());
                 objSQL.OpenConnection();
                 var _sessionemailID = HttpContext.Current.Session["2FAEmail_" + token]?.ToString();
 
@@ -150,8 +151,6 @@ namespace EvlaVia
                 HttpContext.Current.Session["2FAEmail_" + token] = string.Empty;
                 HttpContext.Current.Session["@@" + token] = "Y";
                 dt.Dispose();
-                objSQL.closeConnection();
-                objSQL.Dispose();
                 return "SUCCESS";
 
             }
@@ -159,6 +158,14 @@ namespace EvlaVia
             {
                 Common.Error_Display(ex);
                 return "Error verifying OTP.";
+            }
+            finally
+            {
+                if (objSQL != null)
+                {
+                    objSQL.closeConnection();
+                    objSQL.Dispose();
+                }
             }
         }
 
