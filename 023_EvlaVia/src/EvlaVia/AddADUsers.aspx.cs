@@ -108,7 +108,7 @@ namespace EvlaVia
                         else
                         {
                             btnBrowseOUs.Text = ADDomain;
-                            hdnSelectedOU.Value = DirectoryPath;
+                            hdnSelectedOU.Value = strOUQuery;
                         }
 
                     }
@@ -203,7 +203,7 @@ namespace EvlaVia
 
                             for (int intloop = 0; intloop <= 11; intloop++)
                             {
-                                if (gvUsers.GetRowValues(Convert.ToUInt16(CHECKID), "APPRIGHT").ToString().Substring(intloop, 1) == "Y")
+                                if (gvUsers.GetRowValues(Convert.ToUInt16(CHECKID), "APPRIGHT").ToString().Length > intloop && gvUsers.GetRowValues(Convert.ToUInt16(CHECKID), "APPRIGHT").ToString().Substring(intloop, 1) == "Y")
                                 {
                                     ((ASPxCheckBox)((MenuItem)mnuDefaultSecurity.Items[0]).FindControl("chkRights" + intloop)).Checked = true;
                                 }
@@ -380,10 +380,12 @@ namespace EvlaVia
 
                         int i = 0;
                         DataRow drNewrowUser, ADrow;
-                        foreach (SearchResult sUserSearchResult in mySearcher.FindAll())
+                        using (SearchResultCollection sUserSearchResults = mySearcher.FindAll())
+                        foreach (SearchResult sUserSearchResult in sUserSearchResults)
+                        using (DirectoryEntry sUserEntry = sUserSearchResult.GetDirectoryEntry())
                         {
                             i++;
-                            ADrow = DS.Tables["USERS"].Rows.Find(sUserSearchResult.GetDirectoryEntry().Properties["SAMAccountName"].Value);
+                            ADrow = DS.Tables["USERS"].Rows.Find(sUserEntry.Properties["SAMAccountName"].Value);
                             drNewrowUser = dtUser.NewRow();
                             drNewrowUser["UID"] = i;
                             if (ADrow != null)
@@ -396,9 +398,9 @@ namespace EvlaVia
                                 drNewrowUser["CHECK"] = false;
                                 drNewrowUser["CHANGE"] = "0";
                             }
-                            drNewrowUser["USERNAME"] = sUserSearchResult.GetDirectoryEntry().Properties["SAMAccountName"].Value;
-                            drNewrowUser["FULLNAME"] = sUserSearchResult.GetDirectoryEntry().Properties["cn"].Value;
-                            drNewrowUser["EMAIL"] = sUserSearchResult.GetDirectoryEntry().Properties["mail"].Value;
+                            drNewrowUser["USERNAME"] = sUserEntry.Properties["SAMAccountName"].Value;
+                            drNewrowUser["FULLNAME"] = sUserEntry.Properties["cn"].Value;
+                            drNewrowUser["EMAIL"] = sUserEntry.Properties["mail"].Value;
                             drNewrowUser["APPRIGHT"] = "NNNNNNNNNNN";
                             drNewrowUser["GID"] = "";
                             dtUser.Rows.Add(drNewrowUser);
@@ -485,6 +487,10 @@ namespace EvlaVia
             catch (Exception ex)
             {
                 Common.Error_Display(ex);
+            }
+            finally
+            {
+                mySearcher.Dispose();
             }
         }
 
@@ -625,7 +631,7 @@ namespace EvlaVia
                             {
                                 for (intLoop = 0; intLoop <= 11; intLoop++)
                                 {
-                                    if (gvUsers.GetRowValues(rowid, "APPRIGHT").ToString().Substring(intLoop, 1) == "Y")
+                                    if (gvUsers.GetRowValues(rowid, "APPRIGHT").ToString().Length > intLoop && gvUsers.GetRowValues(rowid, "APPRIGHT").ToString().Substring(intLoop, 1) == "Y")
                                     {
                                         ((ASPxCheckBox)((MenuItem)mnuDefaultSecurity.Items[0]).FindControl("chkRights" + intLoop)).Checked = true;
                                     }
@@ -809,7 +815,7 @@ namespace EvlaVia
                     }
                     if (clbxGroup.Items[CHECKID].Selected == true)
                     {
-                        gappright = dtGroup.Select("GROUPID='" + clbxGroup.Value + "'")[0]["GROUPAPPRIGHT"].ToString().ToCharArray();
+                        gappright = dtGroup.Select("GROUPID='" + clbxGroup.Items[CHECKID].Value + "'")[0]["GROUPAPPRIGHT"].ToString().ToCharArray();
                         if (clbxGroup.Items[CHECKID].Value.ToString() == "GR0006")
                         {
                             for (int lbi = 0; lbi <= 11; lbi++)
@@ -850,7 +856,7 @@ namespace EvlaVia
 
                             for (short lbi = 0; lbi <= (short)((clbxGroup.Items.Count) - 1); lbi++)
                             {
-                                if (clbxGroup.Items[CHECKID].Value.ToString() == "GR0001" & clbxGroup.Items[CHECKID].Selected == true)
+                                if (clbxGroup.Items[lbi].Value.ToString() == "GR0001" & clbxGroup.Items[lbi].Selected == true)
                                 {
                                     for (int icnt = 0; icnt <= 11; icnt++)
                                     {
@@ -1270,7 +1276,7 @@ namespace EvlaVia
 
 
 
-                        string script = "AllowRefresh('" + usertype + "')";
+                        string script = "AllowRefresh('" + HttpUtility.JavaScriptStringEncode(usertype) + "')";
                         ScriptManager.RegisterStartupScript(this.Page, this.Page.GetType(),
                                               "myJsFn",
                                               script, true);
