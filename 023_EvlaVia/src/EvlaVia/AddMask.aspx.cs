@@ -16,10 +16,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
                 objDB = new clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
 
@@ -63,6 +60,10 @@ namespace EvlaVia
                     }
                     else if (strPostBackType.Contains("BTNDELMASK_CLICK"))
                     {
+                        if (lstMask.SelectedItem == null)
+                        {
+                            return;
+                        }
 
 
                         string strMaskIDx = lstMask.SelectedItem.Value.ToString();
@@ -72,7 +73,7 @@ namespace EvlaVia
 
                         objDB.cmdExecuteNonQuery("DELETE FROM MASK WHERE MASKID='" + strMaskIDSql + "'", null, null, null, null);
 
-                        DataTable TheTable = (DataTable) this.lstMask.DataSource;
+                        DataTable TheTable = (DataTable)ViewState["dslstMask"];
                        
                         DataRow[] Rows = TheTable.Select("MASKID='" + strMaskIDx + "'");
                         if (Rows.Count() > 0)
@@ -81,6 +82,8 @@ namespace EvlaVia
                         }
                       
                         TheTable.AcceptChanges();
+                        this.lstMask.DataSource = TheTable;
+                        this.lstMask.DataBind();
                         ViewState["dslstMask"] = TheTable;
                         UPProperties.Update();
                     }
