@@ -907,7 +907,7 @@ namespace EvlaVia
                                 arrAfterSaveRmVD.Clear();
                                 arrAfterSaveAdded.Clear();
                                 arrAfterSave.Clear();
-                                ScriptManager.RegisterClientScriptBlock(this.btnSave, this.GetType(), "", "window.showerrormessage('" + strerormsg + "')", true);
+                                ScriptManager.RegisterClientScriptBlock(this.btnSave, this.GetType(), "", "window.showerrormessage('" + strerormsg.Replace("'", "\\'") + "')", true);
                                 return;
                             }
 
@@ -918,11 +918,11 @@ namespace EvlaVia
 
                         if (arrlRemMapId.Count > 0)
                         {
-                            // A single removed MAPID gets a trailing ♠ here. Several are joined
+                            // A single removed MAPID is used as is. Several are joined
                             // with ♠ between entries only.
                             if (arrlRemMapId.Count == 1)
                             {
-                                MAPID2 = arrlRemMapId[0].ToString() + "♠";
+                                MAPID2 = arrlRemMapId[0].ToString();
 
                             }
                             else
@@ -1289,8 +1289,8 @@ namespace EvlaVia
 
                         strValues.Add(INDEXRELATION);
 
-                        // If UPDATEPROFILE fails, the error is displayed and execution continues
-                        // to the mapping save below.
+                        // If UPDATEPROFILE fails, the error is displayed and the mapping save
+                        // below is skipped.
                         try
                         {
                             objDB.storeProcedureNonQuery("UPDATEPROFILE", strParameters, strValues);
@@ -1298,6 +1298,7 @@ namespace EvlaVia
                         catch (Exception ex)
                         {
                             Common.Error_Display(ex);
+                            return;
                         }
 
 
