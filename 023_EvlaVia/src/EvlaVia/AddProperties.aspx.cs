@@ -492,7 +492,7 @@ namespace EvlaVia
                     {
                         strmaskid = "-1";
                     }
-                    bool blnpropsetrelation = Convert.ToBoolean(hfPropID.Get("SETRELATION").ToString());
+                    bool blnpropsetrelation = hfPropID.Get("SETRELATION").ToString() != "" && Convert.ToBoolean(hfPropID.Get("SETRELATION").ToString());
                     string strPostBackControlClientPropVal = "";
                     // The client passes its command in the event argument. Checks use Contains, so
                     // one command name must not appear inside another.
@@ -1297,8 +1297,8 @@ namespace EvlaVia
         /// <summary>
         /// This inserts a new numeric mask when strmaskid is "-1", and otherwise updates the given
         /// mask. Only on insert is the new id taken from the first output parameter and stored in
-        /// MASKID. On any exception it logs and returns "-1", and callers then save the property
-        /// with no mask.
+        /// MASKID. On any exception it logs and rethrows, so the caller does not save the property
+        /// and the error is reported.
         /// </summary>
         private string addeditnewmask(string maskstring,string strmaskid)
         {
@@ -1386,7 +1386,7 @@ namespace EvlaVia
             {
                 strmaskid = "-1";
                 Common.WriteLog(ex.ToString());
-                return strmaskid;
+                throw;
             }
         }
         /// <summary>
