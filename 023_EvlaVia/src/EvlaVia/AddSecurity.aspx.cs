@@ -108,17 +108,23 @@ namespace EvlaVia
                         string groupId = Request[postEventArgumentID].Replace("Setrights_Group##", null).Split(new string[] { "##" }, StringSplitOptions.None)[0];                        
                         DB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                         DB.OpenConnection();
-                        if (groupId.ToString().StartsWith("GR"))
+                        try
                         {
-                            hdnIsReadOnly.Value = DB.cmdExecuteScalar("SELECT READONLYGROUP FROM GROUPMASTER WHERE GROUPID='" + groupId.Replace("'", "''") + "'", false).ToString();
+                            if (groupId.ToString().StartsWith("GR"))
+                            {
+                                hdnIsReadOnly.Value = DB.cmdExecuteScalar("SELECT READONLYGROUP FROM GROUPMASTER WHERE GROUPID='" + groupId.Replace("'", "''") + "'", false).ToString();
+                            }
+                            else
+                            {
+                                // Unlike the first load, a user's read-only flag here comes from
+                                // USERMASTER for the selected user.
+                                hdnIsReadOnly.Value = DB.cmdExecuteScalar("SELECT READONLYUSER FROM USERMASTER WHERE USERID='" + groupId.Replace("'", "''") + "'", false).ToString();
+                            }
                         }
-                        else
+                        finally
                         {
-                            // Unlike the first load, a user's read-only flag here comes from
-                            // USERMASTER for the selected user.
-                            hdnIsReadOnly.Value = DB.cmdExecuteScalar("SELECT READONLYUSER FROM USERMASTER WHERE USERID='" + groupId.Replace("'", "''") + "'", false).ToString();
+                            DB.closeConnection();
                         }
-                        DB.closeConnection();
                         // hdnIsReadOnly must be set before this call because set_group_rights
                         // reads it to decide which boxes stay enabled.
                         set_group_rights(groupId);
@@ -130,9 +136,9 @@ namespace EvlaVia
 
 
             }
-            catch (Exception)
+            catch (Exception ex)
             {
-
+                Common.Error_Display(ex);
             }
             finally
             {
