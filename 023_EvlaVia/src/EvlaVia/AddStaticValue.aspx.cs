@@ -21,10 +21,10 @@ namespace EvlaVia
                 if (!IsPostBack)
                 {
                     // A missing PRID becomes "-1", which has no third '_' part, so the lookup
-                    // below ends in the empty catch with nothing bound.
+                    // below is skipped and nothing is bound.
                     String strPRID = String.IsNullOrEmpty(Request["PRID"]) ? "-1" : Request["PRID"].ToString().Trim();
 
-                    if (!String.IsNullOrEmpty(strPRID.Split('_')[2]) && strPRID != "-1")
+                    if (strPRID != "-1" && strPRID.Split('_').Length > 2 && !String.IsNullOrEmpty(strPRID.Split('_')[2]))
                     {
                         // The third '_'-separated part is the property ID, e.g. "a_b_7" gives 7.
                         // Quotes are doubled to stay inside the literal. The same column is
@@ -46,7 +46,10 @@ namespace EvlaVia
                     }
                 }               
             }
-            catch{}
+            catch (Exception ex)
+            {
+                Common.Error_Display(ex);
+            }
         }
     }
 }
