@@ -222,6 +222,13 @@ namespace EvlaVia
             {
                 Common.Error_Display(ex);
             }
+            finally
+            {
+                if (objDB != null)
+                {
+                    objDB.closeConnection();
+                }
+            }
         }
 
         /// <summary>
