@@ -251,9 +251,9 @@ namespace EvlaVia
             switch (e.Column.FieldName)
             {
                 case "Condition":
-                    // The Condition column is blanked for visible index 1, and the other rows show
+                    // The Condition column is blanked for visible index 0, and the other rows show
                     // their stored AND/OR.
-                    if (VisibleIndexOfRow == 1)
+                    if (VisibleIndexOfRow == 0)
                     { e.Value = ""; }
                     else { e.Value = condition; }
                     break;
@@ -285,6 +285,11 @@ namespace EvlaVia
                 }
                 else
                 {
+                    if (objDB != null)
+                    {
+                        objDB.closeConnection();
+                        objDB.Dispose();
+                    }
                     objDB = new clsSQLDBOperation(Common.GetConnStr());
                     objDB.OpenConnection();
                     // The SID value has single quotes doubled before being placed inside the
@@ -647,6 +652,11 @@ namespace EvlaVia
         private void SetProfileSearch(DataTable dtsrchprofile, string str)
         {
             dtSearchProfile.Rows.Clear();
+            if (objDB != null)
+            {
+                objDB.closeConnection();
+                objDB.Dispose();
+            }
             objDB = new clsSQLDBOperation(Common.GetConnStr());
             objDB.OpenConnection();
             for (int i = 0; i <= dtsrchprofile.Rows.Count - 1; i++)
@@ -1247,7 +1257,7 @@ namespace EvlaVia
                 ASPxComboBox comboBoxEditor2 = (ASPxComboBox)gv.FindEditFormTemplateControl("PropertyEditor");
                 if (comboBoxEditor2 != null)
                 {
-                    if (comboBoxEditor2.Value.ToString() == "")
+                    if (comboBoxEditor2.Value == null || comboBoxEditor2.Value.ToString() == "")
                     {
                         row["PROPERTYID"] = "-99";
                         row["PROPERTYNAME"] = Resource.Search_Any;
@@ -2039,6 +2049,8 @@ namespace EvlaVia
                     objDB = new clsSQLDBOperation(Common.GetConnStr());
                     objDB.OpenConnection();
                     objDB.storeProcedureNonQuery("UPDATESAVESEARCH", al_table, al_csp_val);
+                    objDB.closeConnection();
+                    objDB.Dispose();
 
                     System.Web.UI.ScriptManager.RegisterClientScriptBlock(this.btnSaveSearch, this.GetType(), "", "window.parent.UpdatemainSearch('SearchTreeSS')", true);
                 }
