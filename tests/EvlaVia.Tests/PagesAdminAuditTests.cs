@@ -53,6 +53,16 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void AFilesAuditTrailListsTheEventsOfAnExternalUser()
+        {
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000925', 'shared.txt', 'Shared', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x61626364, 'N')");
+            Sql("INSERT INTO EXTERNALUSER (USERID, USERNAME, DELFLAG) VALUES ('EU0925', 'visitor925', '1')");
+            Sql("INSERT INTO AUDITEVENT (FILEID, USERID, EVENT, EVENTTIME, REMARKS) VALUES ('FL00000925', 'EU0925', 6, GETDATE(), 'renamed by a guest')");
+            Login();
+            Assert.Matches("<td[^>]*>visitor925</td>", Get("AuditTrail.aspx?FID=FL00000925&Mode=0"));
+        }
+
+        [Fact]
         public void AnUploadAndADeleteFromTheExplorerReachTheAuditTrail()
         {
             Login();

@@ -172,7 +172,7 @@ namespace EvlaVia
                 string strUserName = "", strEvevnt = string.Empty;
                 if (mode == 0)
                 {
-                    strUserName = " U.USERNAME LIKE '%%' ";
+                    strUserName = " (U.USERNAME LIKE '%%' OR EU.USERNAME LIKE '%%') ";
                     string strsql = "SELECT ISNULL(C.FILENAME, F.FOLDERNAME ) FILEFOLDERNAME,ISNULL(U.USERNAME,'')+ISNULL(EU.USERNAME,'') USERNAME, E.EVENTTIME,"
                         + "CASE E.EVENT WHEN '2' THEN '" + Resources.Resource.frmAudit_Events_Items1 + "'"
                         + "WHEN '3' THEN '" + Resources.Resource.frmAudit_Events_Items2 + "'"
@@ -362,7 +362,7 @@ namespace EvlaVia
                 if (chkDate.Checked == true)
                 {
                     strQuery += string.Format(" AND (E.EVENTTIME BETWEEN '{0}' AND '{1} 23:59:59')",
-                        dtFromDate.Date.ToString("MM/dd/yyyy"), dtToDate.Date.ToString("MM/dd/yyyy"));
+                        dtFromDate.Date.ToString("MM/dd/yyyy", CultureInfo.InvariantCulture), dtToDate.Date.ToString("MM/dd/yyyy", CultureInfo.InvariantCulture));
                 }
                 strQuery  += " ORDER BY E.EVENTTIME DESC";
 
@@ -480,7 +480,7 @@ namespace EvlaVia
                 if (chkDate.Checked == true)
                 {
                     strQuery += string.Format(" AND (E.EVENTTIME BETWEEN '{0}' AND '{1} 23:59:59')",
-                        dtFromDate.Date.ToString("MM/dd/yyyy"), dtToDate.Date.ToString("MM/dd/yyyy"));
+                        dtFromDate.Date.ToString("MM/dd/yyyy", CultureInfo.InvariantCulture), dtToDate.Date.ToString("MM/dd/yyyy", CultureInfo.InvariantCulture));
                 }
                 strQuery  += " ORDER BY E.EVENTTIME DESC";
 
