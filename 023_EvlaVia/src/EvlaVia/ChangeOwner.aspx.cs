@@ -129,7 +129,7 @@ public void saveData(string userName, string userId)
         objDB.closeConnection();
         objDB.Dispose();
         Common.AddEvent(ViewState["FFID"].ToString(), AuditEvent.ChangedOwner, string.Format(Resources.Resource.AuditRemarks_FromTo, clsAppSetting.ApplicationSetting.UserName, userName), AuditAccess.Access, 2);
-        ScriptManager.RegisterClientScriptBlock(this, this.GetType(), "", "window.parent.closeChangeOwner('','" + userName + "','" + userId + "');", true);
+        ScriptManager.RegisterClientScriptBlock(this, this.GetType(), "", "window.parent.closeChangeOwner('','" + System.Web.HttpUtility.JavaScriptStringEncode(userName) + "','" + System.Web.HttpUtility.JavaScriptStringEncode(userId) + "');", true);
     }
     catch (Exception ex)
     {
