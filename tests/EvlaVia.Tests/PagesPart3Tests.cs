@@ -76,6 +76,16 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void ChangingOnesOwnPasswordMailsItToOnesOwnAddress()
+        {
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, EMAIL, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR0097', 'SELFMAIL', PASSWARD, 'selfmail@example.test', '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            Login("SELFMAIL");
+            string form = http.GetStringAsync(site.Url + "Change_Password.aspx").Result;   // no USERID: his own password
+            Post("Change_Password.aspx", form, new Dictionary<string, string> { { "txtNewPwd", "Secret#12345" }, { "txtConfirmPwd", "Secret#12345" }, { "chbxemail", "chbxemail" }, { "btnOk", "OK" } });
+            Assert.Equal(1, (int)Sql("SELECT COUNT(*) FROM EMAILALERTQUEUE WHERE EMAILTO = 'selfmail@example.test'"));
+        }
+
+        [Fact]
         public void LogoutEndsTheSession()
         {
             Login();

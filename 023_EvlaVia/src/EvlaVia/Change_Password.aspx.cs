@@ -43,11 +43,11 @@ public class Change_Password : System.Web.UI.Page
             ReqestFrom = Request.QueryString["REQUESTFROM"]; //here we are get request as null if the request is not external or it will come from request queryString as 'EXTERNAL' if the request is external
             if (ReqestFrom == "EXTERNAL")
             {
-                strEmail = objDB.cmdExecuteScalar("SELECT EMAIL FROM EXTERNALUSER WHERE USERID='" + (struid ?? "").Replace("'", "''") + "'", false).ToString();
+                strEmail = objDB.cmdExecuteScalar("SELECT EMAIL FROM EXTERNALUSER WHERE USERID='" + (struid ?? Convert.ToString(clsAppSetting.ApplicationSetting.UserID) ?? "").Replace("'", "''") + "'", false).ToString();
             }
             else
             {
-                strEmail = objDB.cmdExecuteScalar("SELECT EMAIL FROM USERMASTER WHERE USERID='" + (struid ?? "").Replace("'", "''") + "'", false).ToString();
+                strEmail = objDB.cmdExecuteScalar("SELECT EMAIL FROM USERMASTER WHERE USERID='" + (struid ?? Convert.ToString(clsAppSetting.ApplicationSetting.UserID) ?? "").Replace("'", "''") + "'", false).ToString();
             }
 
             //here we are getting Email from external User and Email from User Master and set its to StrEmail
@@ -134,11 +134,11 @@ public class Change_Password : System.Web.UI.Page
 
                         if (ReqestFrom == "EXTERNAL")
                         {
-                            strSql = "SELECT CASE WHEN FULLNAME IS NULL THEN USERNAME WHEN FULLNAME='' THEN USERNAME ELSE FULLNAME END UNAME FROM EXTERNALUSER WHERE USERID='" + (struid ?? "").Replace("'", "''") + "'";
+                            strSql = "SELECT CASE WHEN FULLNAME IS NULL THEN USERNAME WHEN FULLNAME='' THEN USERNAME ELSE FULLNAME END UNAME FROM EXTERNALUSER WHERE USERID='" + (struid ?? Convert.ToString(clsAppSetting.ApplicationSetting.UserID) ?? "").Replace("'", "''") + "'";
                         }
                         else
                         {
-                            strSql = "SELECT CASE WHEN FULLNAME IS NULL THEN USERNAME WHEN FULLNAME='' THEN USERNAME ELSE FULLNAME END UNAME FROM USERMASTER WHERE USERID='" + (struid ?? "").Replace("'", "''") + "'";
+                            strSql = "SELECT CASE WHEN FULLNAME IS NULL THEN USERNAME WHEN FULLNAME='' THEN USERNAME ELSE FULLNAME END UNAME FROM USERMASTER WHERE USERID='" + (struid ?? Convert.ToString(clsAppSetting.ApplicationSetting.UserID) ?? "").Replace("'", "''") + "'";
                         }
                         string Username = objDB.cmdExecuteScalar(strSql, false).ToString();
                         strBody = "<table width=100% cellspacing=0 border=0 align=Left style=\"font-family: verdana; font-size: 90%;color: black\">";
