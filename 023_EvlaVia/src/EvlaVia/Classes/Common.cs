@@ -79,6 +79,7 @@ namespace EvlaVia.Classes
         {
             try
             {
+                _FileMemorystream.SetLength(0);
                 if (ReadFromCheckoutList == false)
                 {
                     if (strFileID.StartsWith("FL") == true && strFileID.Length == 15)
@@ -195,7 +196,7 @@ namespace EvlaVia.Classes
                 else
                 {
 
-                    for (Int64 v_fileOffset = 1; v_fileOffset <= v_FilestreamLength - 1; v_fileOffset += v_fileChunksize)
+                    for (Int64 v_fileOffset = 1; v_fileOffset <= v_FilestreamLength; v_fileOffset += v_fileChunksize)
                     {
                         if (v_fileOffset + v_fileChunksize <= v_FilestreamLength)
                         {
@@ -282,6 +283,7 @@ namespace EvlaVia.Classes
             }
             catch (Exception ex)
             {
+                if (this.objDB != null) this.objDB.closeConnection();
                 Common.Error_Display(ex);
                 return false;
             }
