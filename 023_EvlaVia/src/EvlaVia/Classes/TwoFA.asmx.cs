@@ -113,19 +113,26 @@ namespace EvlaVia.Classes
         [WebMethod]
         public static bool SaveTwoFA(string secret, string userid)
         {
+            clsSQLDBOperation objDB = null;
             try
             {
-                clsSQLDBOperation objDB = new clsSQLDBOperation(Common.GetConnStr());
+                objDB = new clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
                 string newscrt= ModMain.EncryptString(secret, "1m22vvv5");
                 objDB.cmdExecuteNonQuery("UPDATE USERMASTER SET TWOFACODE='"+ (newscrt ?? "").Replace("'", "''") + "' WHERE USERID='"+(userid ?? "").Replace("'", "''")+"'");
-                objDB.closeConnection();
-                objDB.Dispose();
                 return true;
             }
             catch(Exception ex)
             {
                 return false;
+            }
+            finally
+            {
+                if (objDB != null)
+                {
+                    objDB.closeConnection();
+                    objDB.Dispose();
+                }
             }
         }
 
