@@ -158,7 +158,7 @@ namespace EvlaVia
                         }
                         if (StaticLoc)
                         {
-                            using (FileStream stream = new FileStream(PathInFolder(System.Web.HttpContext.Current.Server.MapPath(System.Web.HttpContext.Current.Request.ApplicationPath + "Upload"), FileFolderName), FileMode.Create, FileAccess.Write))
+                            using (FileStream stream = new FileStream(PathInFolder(System.Web.HttpContext.Current.Server.MapPath(System.Web.HttpContext.Current.Request.ApplicationPath + "/Upload"), FileFolderName), FileMode.Create, FileAccess.Write))
                             {
                                 stream.Write(Document, 0, Document.Length);
                                 stream.Close();
@@ -166,7 +166,7 @@ namespace EvlaVia
                         }
                         objDBOperation.closeConnection();
                         //IsfromAPi is for call from api
-                        if (!IsfromAPi)
+                        if (!IsfromAPi && System.Web.HttpContext.Current.Session["GridData"] != null)
                         {
                             DataRow[] gridRows = null;
 
@@ -186,6 +186,10 @@ namespace EvlaVia
                         return false;
                     }
                     #endregion
+                }
+                else if (FileFolderID.Substring(0, 2) == "FD")
+                {
+                    GetFolderFile(FileFolderID, 0, blnSubFolder, UserID);
                 }
                 return true;
             }
@@ -209,7 +213,6 @@ namespace EvlaVia
             var ParameterDirec = new System.Collections.ArrayList();
             var ParameterOut = new System.Collections.ArrayList();
             DBOperation.clsSQLDBOperation objDBOperation = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
-            VersionNotes = VersionNotes.Replace("'", "''");
             try
             {
                 if (FileFolderID.Substring(0, 2) == "FD")
@@ -650,7 +653,7 @@ namespace EvlaVia
                         }
                         ParameterName.Add("HASHCODEB");
                         byte[] bytMsgCode = null;
-                        string fileExt = Path.GetExtension(Path.GetExtension(OriginalFilename));
+                        string fileExt = (Path.GetExtension(Path.GetExtension(OriginalFilename)) ?? "").ToUpperInvariant();
                         if (fileExt == ".MSG" | fileExt == ".EML")
                         {
                             if (src_document != null)
@@ -889,14 +892,14 @@ namespace EvlaVia
                     container = (DataTable)objDBOperation.cmdDataTable("SELECT FOLDERID,FOLDERNAME FROM FOLDERSTRUCTURE WHERE FOLDERHEADER ='" + SqlEscape(strObjID) + "'");
                     for (int i = 0; i <= container.Rows.Count - 1; i++)
                     {
-                        GetFolderFile(container.Rows[i]["FOLDERID"].ToString(), intPara, blnSubFolder, UserID);
+                        GetFolderFile(container.Rows[i]["FOLDERID"].ToString(), intPara, blnSubFolder, UserID, FileFolderName, FileSize, FilePageCount, VersionNotes, blnCreateVersion, blnKeepCheckoutFile, Notes, SectionID, FlagID, WFID, NotifyOwner, NotifyUser, NotifyUserList);
                     }
                 }
                 #endregion
             }
-            catch (Exception ex)
+            catch (Exception)
             {
-                Common.Error_Display(ex);
+                throw;
             }
             finally
             {
@@ -1049,10 +1052,16 @@ namespace EvlaVia
                 ParameterDirec.Add(1);
 
                 DBOperation.clsSQLDBOperation objDBOperation = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
-                objDBOperation.OpenConnection();
-                objDBOperation.storeProcedureNonQuery("NEWFILEVERSION", ParameterName, ParameterValue, ParameterDirec, ref ParameterOut, ParameterType, ParameterSize);
-                objDBOperation.closeConnection();
-                objDBOperation.Dispose();
+                try
+                {
+                    objDBOperation.OpenConnection();
+                    objDBOperation.storeProcedureNonQuery("NEWFILEVERSION", ParameterName, ParameterValue, ParameterDirec, ref ParameterOut, ParameterType, ParameterSize);
+                    objDBOperation.closeConnection();
+                }
+                finally
+                {
+                    objDBOperation.Dispose();
+                }
 
                 string newFileid = ParameterOut[0].ToString();
 
