@@ -48,7 +48,7 @@ namespace EvlaVia
                 {
                     strSQL = "UPDATE FOLDERSTRUCTURE  SET FOLDERDELETEFLAG='Y' WHERE FOLDERID='" + DrID.Replace("'", "''") + "'";
                     DB.cmdExecuteNonQuery(strSQL);
-                    PermanentDelete(DrID);
+                    new ClsDeleteFileFolders().PermanentDelete(DrID);
                 }
                 else
                 {
@@ -198,7 +198,17 @@ namespace EvlaVia
                                             {
                                                 if (Path.GetExtension(FileFolderID[i]).ToUpper(Common.getculture()) == ".LNK")
                                                 {
-                                                    DB.cmdExecuteNonQuery("DELETE FROM CONTAINER WHERE FILEID='" + FileFolderID[i].Replace("'", "''") + "'");
+                                                    clsSQLDBOperation lnkDB = new clsSQLDBOperation(Common.GetConnStr());
+                                                    lnkDB.OpenConnection();
+                                                    try
+                                                    {
+                                                        lnkDB.cmdExecuteNonQuery("DELETE FROM CONTAINER WHERE FILEID='" + FileFolderID[i].Replace("'", "''") + "'");
+                                                    }
+                                                    finally
+                                                    {
+                                                        if (lnkDB.blnConOpen) { lnkDB.closeConnection(); }
+                                                        lnkDB.Dispose();
+                                                    }
                                                 }
                                                 else
                                                 {
