@@ -77,9 +77,6 @@ namespace EvlaVia
                     DB.cmdExecuteNonQuery(strSql);
                 }
             }
-            catch (Exception)
-            {
-            }
             finally
             {
                 DB.closeConnection();
