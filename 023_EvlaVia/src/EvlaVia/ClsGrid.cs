@@ -665,7 +665,7 @@ namespace EvlaVia
                                         }
                                     }
                                     else if (string.IsNullOrEmpty(pdr["PROPERTYVALUE"].ToString().Trim()))
-                                        dr[pdr["PROPERTYID"].ToString()] = null;
+                                        dr[pdr["PROPERTYID"].ToString()] = DBNull.Value;
                                     else
                                         dr[pdr["PROPERTYID"].ToString()] = pdr["PROPERTYVALUE"].ToString();
                                 }
@@ -693,7 +693,7 @@ namespace EvlaVia
                             // checked out by the current user, 2 is checked out by someone else.
                             if (dr["CHECK OUT"] == DBNull.Value)
                                 rlCount = 0;
-                            else if (dr["CHECK OUT"] == clsAppSetting.ApplicationSetting.UserID)
+                            else if (dr["CHECK OUT"].ToString() == clsAppSetting.ApplicationSetting.UserID)
                                 rlCount = 1;
                             else
                                 rlCount = 2;
@@ -3082,6 +3082,11 @@ namespace EvlaVia
             finally
             {
                 dt_New.Dispose();
+                if (DB != null)
+                {
+                    DB.closeConnection();
+                    DB.Dispose();
+                }
             }
         }
 
