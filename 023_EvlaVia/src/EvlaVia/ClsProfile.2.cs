@@ -85,7 +85,7 @@ namespace EvlaVia
                         }
                     }
 
-                    if (DR["UNIQUEVAL"].ToString().ToUpper() == "TRUE")
+                    if (DR["UNIQUEVAL"].ToString().ToUpper() == "TRUE" && DR["PROPERTYVALUE"].ToString().Trim() != "")
                     {
                         if (uniqueprop.Contains(DR["PROPERTYID"]))
                         {
