@@ -99,7 +99,7 @@ namespace EvlaVia
 					foreach (DataRow r in DtExternal.Rows)
 					{
 						string s = r["PROPERTYIDS"].ToString();
-						if (s.Contains(currentpropertyid))
+						if (s.Split(',').Contains(currentpropertyid))
 						{
 							foundmatch = true;
 							if (r["DEPENDENTON"].ToString() == "")
@@ -244,7 +244,7 @@ namespace EvlaVia
 
 							else if (r["DEPENDENTON"].ToString() != "")
 							{
-								if (!DSLKP.Tables.Contains(currentpropertyid) && r["PROPERTYIDS"].ToString().Contains(currentpropertyid))
+								if (!DSLKP.Tables.Contains(currentpropertyid) && r["PROPERTYIDS"].ToString().Split(',').Contains(currentpropertyid))
 								{
 									string[] deppropids = r["DEPENDENTON"].ToString().Split(',');
 									string Query = r["QUERY"].ToString();
@@ -983,6 +983,8 @@ namespace EvlaVia
 						}
 					}
 
+				}
+
 					if (((DataRowView)GrdRow.DataItem)["DATATYPE"].ToString().ToUpper(cl) == "EXTERNAL")
 					{
 						ASPxComboBox TxtPropVal = (ASPxComboBox)GrdRow.Cells[1].FindControl("CmbPropValue");
@@ -1044,7 +1046,6 @@ namespace EvlaVia
 							}
 						}
 					}
-				}
 			}
 			catch (Exception ex)
 			{
