@@ -334,8 +334,9 @@ namespace EvlaVia
 
 
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                Common.Error_Display(ex);
             }
             finally
             {
