@@ -98,6 +98,7 @@ namespace EvlaVia
             {
                 ds.Dispose();
                 DB.closeConnection();
+                DB.Dispose();
             }
         }
 
