@@ -494,7 +494,7 @@ namespace EvlaVia
                         // the LIST check it is added to SEID_List, so later rows sharing that
                         // security entry skip the lookup. Rows whose SEID fails are skipped and
                         // never enter the list, so each failing row is checked again.
-                        if (clsAppSetting.ApplicationSetting.UserID != DS.Tables[0].Rows[i]["OWNERID"] && !SEID_List.Contains(DS.Tables[0].Rows[i]["SEID"]))
+                        if (clsAppSetting.ApplicationSetting.UserID != DS.Tables[0].Rows[i]["OWNERID"].ToString() && !SEID_List.Contains(DS.Tables[0].Rows[i]["SEID"]))
                         {
                             DataRow[] DR = null;
                             // The matching SECURITY rows for this SEID are handed to the rights
@@ -528,16 +528,21 @@ namespace EvlaVia
                                 // written, the catch gives the node the fixed icon 2.png, so one
                                 // bad icon never drops the folder from the tree.
                                 byte[] fileContent = (byte[])DB.cmdExecuteScalar("SELECT ICON FROM ICONMASTER WHERE ICONID=" + Convert.ToInt64(DS.Tables[0].Rows[i]["ICONID"]), false);
-                                // FileMode.Create replaces any partial file of the same name, so a
+                                // A file left by a failed write is removed in the catch, so a
                                 // later request rewrites the whole icon.
-                                System.IO.FileStream outfile = new System.IO.FileStream(System.Web.HttpContext.Current.Server.MapPath("images\\Folder\\" + DS.Tables[0].Rows[i]["ICONID"].ToString() + ".png"), System.IO.FileMode.Create);
-                                outfile.Seek(0, System.IO.SeekOrigin.Begin);
-                                outfile.Write(fileContent, 0, fileContent.Length);
-                                outfile.Close();
+                                using (System.IO.FileStream outfile = new System.IO.FileStream(System.Web.HttpContext.Current.Server.MapPath("images\\Folder\\" + DS.Tables[0].Rows[i]["ICONID"].ToString() + ".png"), System.IO.FileMode.Create))
+                                {
+                                    outfile.Seek(0, System.IO.SeekOrigin.Begin);
+                                    outfile.Write(fileContent, 0, fileContent.Length);
+                                    outfile.Close();
+                                }
                                 values.Add("ICON", "images/Folder/" + DS.Tables[0].Rows[i]["ICONID"].ToString() + ".png");
                             }
                             catch (Exception ex)
                             {
+                                string iconPath = System.Web.HttpContext.Current.Server.MapPath("images\\Folder\\" + DS.Tables[0].Rows[i]["ICONID"].ToString() + ".png");
+                                if (System.IO.File.Exists(iconPath))
+                                    System.IO.File.Delete(iconPath);
                                 values.Add("ICON", "images/Folder/2.png");
                             }
                         }
@@ -684,7 +689,7 @@ namespace EvlaVia
                         Dictionary<string, string> values;
                         // Same LIST-right filter as GetDrawers: owned rows pass without a check
                         // and an SEID that has passed once is not checked again.
-                        if (clsAppSetting.ApplicationSetting.UserID != DS.Tables[0].Rows[i]["OWNERID"] && !SEID_List.Contains(DS.Tables[0].Rows[i]["SEID"]))
+                        if (clsAppSetting.ApplicationSetting.UserID != DS.Tables[0].Rows[i]["OWNERID"].ToString() && !SEID_List.Contains(DS.Tables[0].Rows[i]["SEID"]))
                         {
                             DataRow[] DR = null;
                             DR = FolderSecurity.Select("SECURITYID='" + DS.Tables[0].Rows[i]["SEID"] + "'");
@@ -710,14 +715,19 @@ namespace EvlaVia
                             try
                             {
                                 byte[] fileContent = (Byte[])DB.cmdExecuteScalar("SELECT ICON FROM ICONMASTER WHERE ICONID=" + Convert.ToInt64(DS.Tables[0].Rows[i]["ICONID"]), false);
-                                System.IO.FileStream outfile = new System.IO.FileStream(System.Web.HttpContext.Current.Server.MapPath("images\\Folder\\" + DS.Tables[0].Rows[i]["ICONID"].ToString() + ".png"), System.IO.FileMode.Create);
-                                outfile.Seek(0, System.IO.SeekOrigin.Begin);
-                                outfile.Write(fileContent, 0, fileContent.Length);
-                                outfile.Close();
+                                using (System.IO.FileStream outfile = new System.IO.FileStream(System.Web.HttpContext.Current.Server.MapPath("images\\Folder\\" + DS.Tables[0].Rows[i]["ICONID"].ToString() + ".png"), System.IO.FileMode.Create))
+                                {
+                                    outfile.Seek(0, System.IO.SeekOrigin.Begin);
+                                    outfile.Write(fileContent, 0, fileContent.Length);
+                                    outfile.Close();
+                                }
                                 values.Add("ICON", "images/Folder/" + DS.Tables[0].Rows[i]["ICONID"].ToString() + ".png");
                             }
                             catch (Exception ex)
                             {
+                                string iconPath = System.Web.HttpContext.Current.Server.MapPath("images\\Folder\\" + DS.Tables[0].Rows[i]["ICONID"].ToString() + ".png");
+                                if (System.IO.File.Exists(iconPath))
+                                    System.IO.File.Delete(iconPath);
                                 // The fallback icon for sub-folders is 1.png, unlike 2.png for
                                 // drawers.
                                 values.Add("ICON", "images/Folder/1.png");
