@@ -79,12 +79,11 @@ namespace EvlaVia
                     DR["DISPLAYSIZE"] = Common.DisplayFileSizeKB(Convert.ToDecimal(DR["FILESIZE"]));
                     // Path.GetExtension keeps the leading dot, so Substring(1) drops it; for
                     // "Report.PDF" this gives ".pdf" and then "pdf.png". A name with no extension
-                    // gives an empty string, and Substring(1) then throws, which sends the whole
-                    // listing to the catch block and returns null.
+                    // gives an empty string, and that row gets the default icon.
                     securePath = Path.GetExtension(DR["SAVEASEXTNAME"].ToString().ToLower(Common.getculture()));
                     // An icon is used only when a matching png exists in the folder images under
                     // the site root; the lowercase extension is the icon's file name.
-                    if (File.Exists(HttpContext.Current.Server.MapPath("images\\Folder\\" + securePath.Substring(1) + ".png")))
+                    if (securePath.Length > 1 && File.Exists(HttpContext.Current.Server.MapPath("images\\Folder\\" + securePath.Substring(1) + ".png")))
                     {
                         DR["ICON"] = securePath.Substring(1) + ".png";
                     }
