@@ -42,15 +42,17 @@ namespace EvlaVia {
                         dtTemp.Rows.Add(drSecu);
                     }
 
+                    Session["dtSecurityOriginal"] = dtTemp.Copy();
                     FillGridRight();
                 }
                 else
                 {
                     if (Request[postEventArgumentID] == "CANCEL")
                     {
+                        dtTemp = (DataTable)Session["dtSecurityOriginal"];
                         if (dtTemp != null)
                         {
-                            Session["dtSecurity"] = dtTemp;
+                            Session["dtSecurity"] = dtTemp.Copy();
                         }
                     }
                     else if (Request[postEventArgumentID] == "REMOVE")
