@@ -88,6 +88,7 @@ namespace EvlaVia.Controls
                 if (Session["ViewerImageID"] != null)
                 {
                     imagingAPI.ReleaseGdPictureImage((int)Session["ViewerImageID"]);
+                    Session.Remove("ViewerImageID");
                 }
 
                 (new LicenseManager()).RegisterKEY("YOUR_GDPICTURE_LICENSE_KEY");
@@ -250,12 +251,13 @@ namespace EvlaVia.Controls
         }
 
         /// <summary>
-        /// Declared new, so a call through a Control reference runs the base Dispose instead. A
-        /// call through IDisposable maps here.
+        /// Overrides the base Dispose, so a call through a Control reference or through
+        /// IDisposable runs here, then runs the base Dispose.
         /// </summary>
-        public new void Dispose()
+        public override void Dispose()
         {
             Dispose(true);
+            base.Dispose();
             GC.SuppressFinalize(this);
         }
        
