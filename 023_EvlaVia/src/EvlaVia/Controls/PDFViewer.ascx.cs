@@ -69,7 +69,7 @@ namespace EvlaVia.Controls
         public void GetFileData()
         {
             ScriptManager.RegisterStartupScript(
-               this.Page, typeof(Page), Guid.NewGuid().ToString(), "GetFileData('" + _PDFFileID + "','" + _PDFFilePath + "');"
+               this.Page, typeof(Page), Guid.NewGuid().ToString(), "GetFileData('" + HttpUtility.JavaScriptStringEncode(_PDFFileID) + "','" + HttpUtility.JavaScriptStringEncode(_PDFFilePath) + "');"
                , true);
         }
 
