@@ -107,7 +107,7 @@ namespace EvlaVia.Controls
 
 
                         string SaveTo = "";
-                        for (int i = 0; i <= message.Attachments.Count - 1; i++)
+                        for (int i = 0; tempfile.Length > 0 && i <= message.Attachments.Count - 1; i++)
                         {
                             if (message.Attachments[i].GetType() == typeof(Storage.Attachment))
                             {
@@ -129,7 +129,7 @@ namespace EvlaVia.Controls
                         if (HtmlFlag == true)
                         { heEmail.Html = BodyHtml; }
                         else
-                        { heEmail.Html = message.BodyText.Replace("\r\n", "<P>"); }
+                        { heEmail.Html = Server.HtmlEncode(message.BodyText).Replace("\r\n", "<P>"); }
                           
 
                         break;
@@ -147,20 +147,23 @@ namespace EvlaVia.Controls
                                 lblFrom.Text = EMLmessage.Headers.From.Raw.ToString();
                         }
                         lblSent.Text = EMLmessage.Headers.DateSent.ToString();
-                        lblSubject.Text = EMLmessage.Headers.Subject.ToString();
+                        lblSubject.Text = EMLmessage.Headers.Subject ?? string.Empty;
            
-                        for (int i = 0; i <= EMLmessage.Attachments.Count - 1; i++)
+                        for (int i = 0; tempfile.Length > 0 && i <= EMLmessage.Attachments.Count - 1; i++)
                         {
-                            string EMLSaveTo = tempfile + "\\" + RemoveInvalidFileNameChars(EMLmessage.Attachments[i].FileName ?? string.Empty);
+                            string EMLFileName = RemoveInvalidFileNameChars(EMLmessage.Attachments[i].FileName ?? string.Empty);
+                            if (EMLFileName.Length == 0)
+                                continue;
+                            string EMLSaveTo = FileExistsMakeNew(tempfile + "\\" + EMLFileName);
                             EMLmessage.Attachments[i].Save(new FileInfo(EMLSaveTo));
                             AddDocs(EMLSaveTo);
                         }
                         if (EMLmessage.HtmlBody != null)
                             heEmail.Html = System.Text.Encoding.UTF8.GetString(EMLmessage.HtmlBody.Body);
                         else if (EMLmessage.TextBody != null)
-                            heEmail.Html = System.Text.Encoding.UTF8.GetString(EMLmessage.TextBody.Body).Replace("\r\n", "<P>");
+                            heEmail.Html = Server.HtmlEncode(System.Text.Encoding.UTF8.GetString(EMLmessage.TextBody.Body)).Replace("\r\n", "<P>");
                         else
-                            heEmail.Html = System.Text.Encoding.UTF8.GetString(EMLmessage.HtmlBody.Body);
+                            heEmail.Html = string.Empty;
 
 
                         break;
