@@ -111,10 +111,15 @@ namespace EvlaVia
                         DataRow[] drWATERMARKTYPE = dtENFORCEWATERMARKAndWATERMARKTYPEAndWATERMARKTEXT.Select("TAGNAME='WATERMARKTYPE'");
                         DataRow[] drWATERMARKTEXT = dtENFORCEWATERMARKAndWATERMARKTYPEAndWATERMARKTEXT.Select("TAGNAME='WATERMARKTEXT'");
 
-                        hfWatermark.Set("ENFORCEWATERMARK", drENFORCEWATERMARK[0]["TAGVAL"].ToString());
-                        hfWatermark.Set("WATERMARKTYPE", drWATERMARKTYPE[0]["TAGVAL"].ToString());
-                        hfWatermark.Set("WATERMARKTEXT", drWATERMARKTEXT[0]["TAGVAL"].ToString());
-                        hfWatermark.Set("WATERMARKTEXT_FIXED", Convert_PropID_NAME(drWATERMARKTEXT[0]["TAGVAL"].ToString()));
+                        if (drENFORCEWATERMARK.Length > 0)
+                            hfWatermark.Set("ENFORCEWATERMARK", drENFORCEWATERMARK[0]["TAGVAL"].ToString());
+                        if (drWATERMARKTYPE.Length > 0)
+                            hfWatermark.Set("WATERMARKTYPE", drWATERMARKTYPE[0]["TAGVAL"].ToString());
+                        if (drWATERMARKTEXT.Length > 0)
+                        {
+                            hfWatermark.Set("WATERMARKTEXT", drWATERMARKTEXT[0]["TAGVAL"].ToString());
+                            hfWatermark.Set("WATERMARKTEXT_FIXED", Convert_PropID_NAME(drWATERMARKTEXT[0]["TAGVAL"].ToString()));
+                        }
                     }
 
                     if (OpMode == "N")
@@ -264,7 +269,7 @@ namespace EvlaVia
         {
             try
             {
-                objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
+                DBOperation.clsSQLDBOperation objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
 
                 var watermarklist = objDB.cmdDataTable("SELECT TOP 100 WATERMARKID FROM  SHARE_LINKS WHERE WATERMARKID <>'' ORDER BY CREATIONDATE DESC").AsEnumerable()
@@ -275,6 +280,7 @@ namespace EvlaVia
                 {
                     txtWatermarkpdf.Items.Add(Convert_PropID_NAME(item));
                 }
+                objDB.closeConnection();
 
             }
             catch (Exception ex)
@@ -820,6 +826,10 @@ namespace EvlaVia
                 }
                 Common.Error_Display(ex);
                 return false;
+            }
+            finally
+            {
+                objDB.closeConnection();
             }
         }
         #endregion
