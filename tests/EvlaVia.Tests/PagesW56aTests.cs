@@ -99,6 +99,15 @@ namespace EvlaVia.Tests
             Assert.DoesNotContain("<td data-field=\"RecptEmail\">sam@example.org</td>", refused);
         }
 
+        [Fact]
+        public void ASignerWhoseAddressHasADotAndASubdomainIsTaken()
+        {
+            LoginToExplorer();
+            string added = AddRecipient(Get(Sign), "Ann", "ann.lee@mail.example.org");
+            Assert.DoesNotContain("Invalid Email-ID.", added);
+            Assert.Contains("<td data-field=\"RecptEmail\">ann.lee@mail.example.org</td>", added);
+        }
+
         /// <summary>A cabinet of its own whose documents take a profile (Import > Files needs one).</summary>
         void ProfiledCabinet()
         {

@@ -500,6 +500,10 @@ namespace EvlaVia
             catch (Exception ex)
             {
                 Common.Error_Display(ex);
+                if (objDB != null && objDB.blnConOpen == true)
+                {
+                    objDB.closeConnection();
+                }
 
             }
         }
@@ -564,7 +568,7 @@ namespace EvlaVia
                 dt.Rows[rowNo]["RecptName"] = n2;
                 dt.Rows[rowNo]["RecptID"] = id2;
                 dt.Rows[rowNo]["RecptEmail"] = e2;
-                dt.Rows[rowNo - 1]["RecptID"] = id1.Substring(0, id1.Length - 2);
+                dt.Rows[rowNo - 1]["RecptID"] = id1;
                 dt.AcceptChanges();
                 Session["dtRecipients"] = dt;
                 GRDRecep.DataSource = dt;
@@ -593,7 +597,7 @@ namespace EvlaVia
                 dt.Rows[rowNo]["RecptName"] = n2;
                 dt.Rows[rowNo]["RecptID"] = id2;
                 dt.Rows[rowNo]["RecptEmail"] = e2;
-                dt.Rows[rowNo + 1]["RecptID"] = id1.Substring(0, id1.Length - 2);
+                dt.Rows[rowNo + 1]["RecptID"] = id1.Substring(0, id1.Length - 1);
                 dt.AcceptChanges();
                 Session["dtRecipients"] = dt;
                 GRDRecep.DataSource = dt;
@@ -1132,8 +1136,16 @@ namespace EvlaVia
                 }
                 return "SUCCESS";
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                Common.Error_Display(ex);
+                if (objDB != null && objDB.blnConOpen == true)
+                {
+                    objDB.closeConnection();
+                }
+                GrdAttachments.DataSource = dtFile;
+                Session["ShareGridData"] = GrdAttachments.DataSource;
+                GrdAttachments.DataBind();
                 return "FAILURE";
             }
         }
@@ -1264,7 +1276,7 @@ namespace EvlaVia
 
         protected void GRDRecep_RowValidating(object sender, ASPxDataValidationEventArgs e)
         {
-            string pattern = @"^\w+@[a-zA-Z_]+?\.[a-zA-Z]{2,3}$";
+            string pattern = @"^[\w.+-]+@[\w-]+(\.[\w-]+)*\.[a-zA-Z]{2,}$";
             foreach (object col in GRDRecep.Columns)
             {
                 GridViewDataColumn dataColumn = col as GridViewDataColumn;
