@@ -277,6 +277,8 @@ namespace EvlaVia
                 case ActionType.SetIndex:
                     objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                     objDB.OpenConnection();
+                    try
+                    {
                     string stringResult = "";
                     // Single quotes are doubled before the ID list is put inside the SQL string
                     // literal.
@@ -329,9 +331,13 @@ namespace EvlaVia
                     btnSetIndex.Text = stringResult;
                     hdnSetIndexIDs.Value = Convert.ToString(value);
                     hdnSetIndexValues.Value = Convert.ToString(value1);
+                    }
+                    finally
+                    {
                     // The connection is closed only after all lookups, because the USERGROUP
                     // branch queries inside the loop.
                     objDB.closeConnection();
+                    }
                     break;
                 case ActionType.SetSection:
                     DDLSection.Value = Convert.ToString(value);
@@ -462,9 +468,12 @@ namespace EvlaVia
         }
         protected void Page_Load(object sender, EventArgs e)
         {
-            // Each request gets a new key, and it is appended to every client-side handler name so
-            // that several copies of this control on one page call their own script functions.
-            uniqueKey = Guid.NewGuid().ToString("N");
+            // Each control instance gets a key on its first load, kept in view state, and it is
+            // appended to every client-side handler name so that several copies of this control
+            // on one page call their own script functions.
+            if (this.ViewState["uniqueKey"] == null)
+                this.ViewState["uniqueKey"] = Guid.NewGuid().ToString("N");
+            uniqueKey = this.ViewState["uniqueKey"].ToString();
 
             // The client handler names carry this request's key, as the control's script does, so
             // they are set on every load; the flag and section lists only on the first.
@@ -527,6 +536,7 @@ namespace EvlaVia
                 DDLSection.ValueField = "SECTIONNAME";
                 DDLSection.DataSource = dt;
                 DDLSection.DataBind();
+                objDB.closeConnection();
                 glkpSecurity.GridView.Width = 400;
                 glkpEmailTemplate.GridView.Width = 400;
             }
