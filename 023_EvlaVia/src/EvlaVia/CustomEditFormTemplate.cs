@@ -35,18 +35,22 @@ namespace EvlaVia {
 			CreateCell(row).Text = ""; 
 			CreateCell(row).Controls.Add(CreateConditionEditor());
 			CreateCell(row).Text = Resources.Resource.Title_Profile;
-			CreateCell(row).Controls.Add(CreateProfileEditor());
+			AddControl(CreateCell(row), CreateProfileEditor());
 			CreateCell(row).Text = Resources.Resource.Search_GVProf_INDEXNAME_Cap;
-			CreateCell(row).Controls.Add(CreatePropertyEditor());
+			AddControl(CreateCell(row), CreatePropertyEditor());
 			CreateCell(row).Text = Resources.Resource.Search_GVProf_CRITERIA_Cap;
 			CreateCell(row).Controls.Add(CreateCriteriaEditor());
 			CreateCell(row).Text = Resources.Resource.Search_GVProf_INDEXVAL_Cap;
-			CreateCell(row).Controls.Add(CreatePropertyValueEditor());
+			AddControl(CreateCell(row), CreatePropertyValueEditor());
 			CreateCell(row).Controls.Add(CreateUpdateButton());
 			CreateCell(row).Controls.Add(CreateCancelButton());
 		}
 		static string SqlQuote(string value) {
 			return value == null ? null : value.Replace("'", "''");
+		}
+		static void AddControl(TableCell cell, Control control) {
+			if (control != null)
+				cell.Controls.Add(control);
 		}
 		ASPxButton CreateUpdateButton() {
 			ASPxButton button = new ASPxButton();
