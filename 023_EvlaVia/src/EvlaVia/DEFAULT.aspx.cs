@@ -452,6 +452,8 @@ namespace EvlaVia
         public bool PasteFileFolder(string[] Ids, string destFolder, string Operation, ref DataTable dtFailedResult, string strSrcParentID)
         {
              DB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
+            try
+            {
             DB.OpenConnection();
             // dtFailedResult is replaced with a new table whatever the caller passed in, so
             // failures from earlier calls are not carried over.
@@ -583,6 +585,12 @@ namespace EvlaVia
                 {
                     return true;
                 }
+            }
+            }
+            finally
+            {
+                DB.closeConnection();
+                DB.Dispose();
             }
 
         }
