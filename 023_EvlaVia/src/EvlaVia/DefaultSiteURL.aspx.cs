@@ -30,6 +30,8 @@ namespace EvlaVia
                     objDB = new clsSQLDBOperation(Common.GetConnStr());
                     objDB.OpenConnection();
                     
+                    try
+                    {
                     // A result of "-1" is not shown, so the text box stays empty.
                     string retval = objDB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='WEBHOST'", false).ToString();
                     
@@ -38,7 +40,11 @@ namespace EvlaVia
                         txtSiteURL.Text = retval;
                     }
 
-                    objDB.closeConnection();
+                    }
+                    finally
+                    {
+                        objDB.closeConnection();
+                    }
 
                 }
                 //save server default settings
@@ -75,12 +81,14 @@ namespace EvlaVia
                         parvl.Add(DBNull.Value);
 
                         objDB.storeProcedureNonQuery("UPDATESERVERSETTINGS", parnm, parvl);
-
-                        objDB.closeConnection();
                     }
                     catch (Exception ex)
                     {
                         Common.Error_Display(ex);
+                    }
+                    finally
+                    {
+                        if (objDB != null) objDB.closeConnection();
                     }
                 }
             }
