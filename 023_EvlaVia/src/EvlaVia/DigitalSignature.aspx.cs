@@ -67,11 +67,17 @@ namespace EvlaVia
 
                         DataTable dtr;
                         dtr = (DataTable)Session["DSSIGNFILES"];
+                        if (dtr == null)
+                        {
+                            dtr = new DataTable("FileList");
+                            dtr.Columns.Add("FileName");
+                            dtr.Columns.Add("ID");
+                        }
                         foreach (String s in arrFFNewID)
                         {
                             // Bug Fixed in case only one file then ',' method replaced file name 
                             // with blank like abc_1.pdf containt _1.pdf browser working on ',' method
-                            if (s.Trim() != FFNewID)
+                            if (s.Trim() != string.Empty)
                             {
                                 DataRow drr = dtr.NewRow();
                                 drr["FileName"] = s;
