@@ -12,7 +12,7 @@ namespace EvlaVia
     public partial class DocumentBrowser : System.Web.UI.Page
     {
 
-        private static DataTable dtSecurity = new DataTable();
+        private DataTable dtSecurity = new DataTable();
         private String[] Securityresults;
         public string[] FFpath;
         public string[] FFNames;
@@ -131,7 +131,7 @@ namespace EvlaVia
                         DDLPath.Value = Resources.Resource.MelranexNode;
                         UpdateFIDs.Value = ""; UpdateFNames.Value = ""; UpdateFFpath.Value = "";UpdateIconPath.Value = "";
                         BtnUpLevel.ClientEnabled = false;
-                        if (Request.QueryString["openmode"] == "1")
+                        if (Convert.ToString(ViewState["mode"]) == "1")
                         {
                             UpdateFFpath.Value = Resources.Resource.MelranexNode;
                             FFIDs = new string[] { "DV" };
@@ -339,6 +339,8 @@ namespace EvlaVia
                             ddlFilter.ClientEnabled = true;
                             DBOperation.clsSQLDBOperation cls = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                             cls.OpenConnection();
+                            try
+                            {
                             string strPath = cls.cmdExecuteScalar("SELECT DBO.ABSOLUTENAMEPATH('" + Exvalues[0].ToString().Replace("'", "''") + "','N')", false).ToString();
                             FFpath = strPath.Split('>');
                             FFNames = strPath.Split('>')[1].Split('\\');
@@ -356,7 +358,11 @@ namespace EvlaVia
                                 if (i == FFIDs.Length - 1) { DDLPath.Text = FFNames[i]; }
                                 if (i == FFIDs.Length - 2) { this.DDLPath.KeyValue = trvMAINexpand.Name.ToString(); DDLPath.Text = trvMAINexpand.Text.ToString(); }
                             }
-                            cls.closeConnection();
+                            }
+                            finally
+                            {
+                                cls.closeConnection();
+                            }
                             TVPath.ExpandAll();
                             if (Exvalues[2] == "TREENODECLICK" || Exvalues[2] == "UPLEVEL")
                             {
