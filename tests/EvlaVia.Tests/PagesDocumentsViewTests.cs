@@ -93,6 +93,18 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void TheLineBreaksOfADocumentsNotesStayAsTheyWereWhenANoteIsAdded()
+        {
+            AddClerk();
+            Sql("UPDATE CONTAINER SET NOTES = 'Opened in May' + CHAR(13) + CHAR(10) + 'Closed in July' WHERE FILEID = 'FL00000971'");
+            HttpClient http = Session("BOOKKEEPER");
+            string page = WebUtility.HtmlDecode(http.GetStringAsync(site.Url + "DocumentNotes.aspx?FFID=FL00000971").Result);
+            string saved = Post(http, "DocumentNotes.aspx?FFID=FL00000971", page, new Dictionary<string, string> { { "TxtNewNotes", "Balanced in June" }, { "BtnSaved", "Save" } });
+            Assert.Contains("Opened in May\r\nClosed in July", saved);
+            Assert.DoesNotContain("\r\r", saved);
+        }
+
+        [Fact]
         public void AQuickEmailQueuesTheDocumentForTheAlertServiceAndIsRefusedWithoutARecipient()
         {
             AddClerk();

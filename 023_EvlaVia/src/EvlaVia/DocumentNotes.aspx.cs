@@ -49,7 +49,7 @@ namespace EvlaVia
                 string existingNotes = Common.FileFolderRight(ffid, RIGHT.OVERWRITEANDDELETE) ? TxtNotes.Text : new ClsDocumentNotes().GetDocumentNotes(ffid);
                 if (existingNotes == null)
                     existingNotes = "";
-                TxtNotes.Text = TxtNewNotes.Text.Trim() != "" ? string.Format(Resources.Resource.Doc_Notes, Common.GetServerDate_DocNotes(), clsAppSetting.ApplicationSetting.UserFullName, Environment.NewLine, TxtNewNotes.Text.Trim(), Environment.NewLine + Environment.NewLine, existingNotes.Trim().Replace("\n", "\r\n")) : existingNotes.Trim();
+                TxtNotes.Text = TxtNewNotes.Text.Trim() != "" ? string.Format(Resources.Resource.Doc_Notes, Common.GetServerDate_DocNotes(), clsAppSetting.ApplicationSetting.UserFullName, Environment.NewLine, TxtNewNotes.Text.Trim(), Environment.NewLine + Environment.NewLine, existingNotes.Trim().Replace("\r\n", "\n").Replace("\n", "\r\n")) : existingNotes.Trim();
                 new ClsDocumentNotes().UpdateDocumentNotes(ffid, TxtNotes.Text.Trim()); Common.AddEvent(ffid, AuditEvent.DocumentNoteChanged, "", AuditAccess.Access, 2);
                 TxtNewNotes.Text = ""; UPNotes.Update();
 
