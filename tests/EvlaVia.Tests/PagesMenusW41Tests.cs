@@ -77,6 +77,19 @@ namespace EvlaVia.Tests
     
 
         [Fact]
+        public void APersonalTaskWithoutADueDateTakesOne()
+        {
+            LoginToExplorer();
+            const string page = "DocumentTask.aspx?TaskType=P&TID=";
+            Post(page, Get(page), "TxtTaskDetails", "Water the plants", "DtDueDate", "2031-05-01 10:00", "RBPriority", "N", "BtnSave", "Save");
+            string id = (string)Sql("SELECT TASKID FROM TASK WHERE TASKTITLE = 'Water the plants'");
+            Sql("UPDATE TASK SET DUEDATE = NULL WHERE TASKID = '" + id + "'");
+            string saved = Post(page + id, Get(page + id), "DtDueDate", "2031-06-01 10:00", "RBPriority", "N", "BtnSave", "Save");
+            Assert.DoesNotContain("Object reference not set", saved);
+            Assert.Equal(new System.DateTime(2031, 6, 1, 10, 0, 0), Sql("SELECT DUEDATE FROM TASK WHERE TASKID = '" + id + "'"));
+        }
+
+        [Fact]
         public void AStatusIsMadeFromTheAdminMenuAndOffered()
         {
             string main = LoginToExplorer();

@@ -87,6 +87,7 @@ namespace EvlaVia
                                     strIconID = strIconID == null ? string.Format(@"images\Folder\{0}.png", strFileFolderName.Substring(strFileFolderName.LastIndexOf(",") + 1)) : strIconID;
                                     strFileFolderName = strFileFolderName.Substring(0, strFileFolderName.IndexOf(","));
                                 }
+                                objclsSQLDBOperation.closeConnection();
 
                                 string strPath = null;
                                 strPath = Common.GetPath(Request["FID"], "N");
@@ -94,7 +95,6 @@ namespace EvlaVia
                                 {
                                     strPath = Request["FID"] + ">" + strFileFolderName;
                                     AddDocs(strPath.Substring(strPath.LastIndexOf("\\") + 1), Request["FID"]);
-                                    AddDocs(strPath.Substring(strPath.LastIndexOf("\\") + 1), strPath.Substring(strPath.IndexOf("\\") + 1, strPath.IndexOf(">") - (strPath.LastIndexOf("\\") + 1)));
                                 }
                                 else if (strPath.Contains("\\"))
                                 {
@@ -121,7 +121,7 @@ namespace EvlaVia
                         {
                             Sch_StartDate = Request["STARTDATE"].ToString();
                             StartDate = Convert.ToDateTime(Sch_StartDate);
-                            DtDueDate.Date = Convert.ToDateTime(StartDate.Month.ToString() + "/" + StartDate.Day.ToString() + "/" + StartDate.Year.ToString() + " " + DateTime.Now.Hour.ToString() + ":" + DateTime.Now.Minute.ToString() + ":" + DateTime.Now.Second.ToString()).AddDays(1);
+                            DtDueDate.Date = new DateTime(StartDate.Year, StartDate.Month, StartDate.Day, DateTime.Now.Hour, DateTime.Now.Minute, DateTime.Now.Second).AddDays(1);
                             ViewState["STARTDATE"] = DtDueDate.Value;
                         }
                         else if (Request["viewtype"] == "Day" || Request["viewtype"] == "WorkWeek" || Request["viewtype"] == "FullWeek")
@@ -216,6 +216,7 @@ namespace EvlaVia
                         if (objclsSQLDBOperation.cmdExecuteScalar("SELECT DOCUMENTTYPE FROM CONTAINER WHERE FILEID='" + SqlEscape(strFileID) + "'", false).ToString() != "0")
                         {
                             Common.ShowMessage(Resources.Resource.App_MessageTitle, Resources.messages.A433);
+                            objclsSQLDBOperation.closeConnection();
                             return;
                         }
                         objclsSQLDBOperation.closeConnection();
@@ -614,7 +615,7 @@ namespace EvlaVia
                 DataTable boundTable = new DataTable();
                 boundTable = (DataTable)ViewState["dtDoc"];
 
-                for(int i = 0; i < boundTable.Rows.Count; i++)
+                for(int i = boundTable.Rows.Count - 1; i >= 0; i--)
                 {
                     if (boundTable.Rows[i]["FILEID"].ToString() == FileID)
                     {
@@ -628,8 +629,11 @@ namespace EvlaVia
                 string[] y = (HdnAddedFileNames.Value).Split(new string[] { "#" }, StringSplitOptions.None);
                 int j = Array.IndexOf(x, FileID);
                 Array.Clear(x, j, 1);
-                Array.Clear(y, j, 1);
+                int k = Array.IndexOf(y, FileName);
+                if (k >= 0)
+                    Array.Clear(y, k, 1);
                 HdnFileIDs.Value = String.Join("#", x);
+                HdnAddedFileNames.Value = String.Join("#", y);
                 ViewState["dtDoc"] = boundTable;
             }
 			catch (Exception ex)
@@ -1156,14 +1160,17 @@ namespace EvlaVia
             {
                 Common.Error_Display(ex);
             }
-            objclsSQLDBOperation.closeConnection();
+            finally
+            {
+                objclsSQLDBOperation.closeConnection();
+            }
         }
 
         protected void DtDueDate_DateChanged(object sender, EventArgs e)
         {
             if (!NewTask)
             {
-                if (DtDueDate.Text != ViewState["DueDate"].ToString())
+                if (DtDueDate.Text != Convert.ToString(ViewState["DueDate"]))
                 {
                     ViewState["DueDateChanged"] = 1;
                 }
