@@ -144,15 +144,35 @@ namespace EvlaVia
                             break;
                         //eForm attachment
                         case "0":
+                            if (Request["FLID"].Trim().StartsWith("FL"))
+                            {
+                                Common.ShowMessage(Resources.Resource.App_MessageTitle, Resources.messages.A49);
+                                Response.AddHeader("MyHeaderForName", "#Error#");
+                                return;
+                            }
                             break;
                         //PRINT
                         case "4":
+                            if (Common.FileFolderRight(Request["FLID"].Trim(), RIGHT.READ) == false)
+                            {
+                                Common.ShowMessage(Resources.Resource.App_MessageTitle, Resources.messages.A49);
+                                Response.AddHeader("MyHeaderForName", "#Error#");
+                                return;
+                            }
                             break;
+                        default:
+                            Common.ShowMessage(Resources.Resource.App_MessageTitle, Resources.messages.A49);
+                            Response.AddHeader("MyHeaderForName", "#Error#");
+                            return;
                     }
                     #endregion
 
                     using (System.Data.DataTable dt = FileDetails(Request["FLID"].Trim(), Request["EVENT"].Trim()))
                     {
+                        if (dt == null)
+                        {
+                            return;
+                        }
 
                         if (dt.Rows.Count > 0)
                         {
