@@ -170,7 +170,7 @@ namespace EvlaVia
             }
             catch (Exception ex)
             {
-                Common.Error_Display(ex);
+                throw;
 
             }
         }
@@ -194,7 +194,7 @@ namespace EvlaVia
             }
             catch (Exception ex)
             {
-                Common.Error_Display(ex);
+                throw;
 
             }
         }
@@ -225,7 +225,7 @@ namespace EvlaVia
             }
             catch (Exception ex)
             {
-                Common.Error_Display(ex);
+                throw;
 
             }
 
@@ -250,7 +250,6 @@ namespace EvlaVia
                 parameters.Add("USERID");
                 parameterValues.Add(clsAppSetting.ApplicationSetting.UserID);
                 objDB.storeProcedureNonQuery("CHECKOUT_FILEFOLDER", parameters, parameterValues);
-                objDB.closeConnection();
 
 
             }
@@ -260,6 +259,8 @@ namespace EvlaVia
             }
             finally
             {
+                if (objDB != null)
+                    objDB.closeConnection();
                 parameters = null;
                 parameterValues = null;
             }
