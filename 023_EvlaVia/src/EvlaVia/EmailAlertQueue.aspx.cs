@@ -40,14 +40,19 @@ namespace EvlaVia
                 else if (Request[postEventArgumentID].StartsWith("DeleteEmail##"))
                 {
                     clsSQLDBOperation objdb = new clsSQLDBOperation(Common.GetConnStr());
+                    try
+                    {
                     objdb.OpenConnection();
 
 
                     string DelDate = dtDelete.Date.ToString("MM-dd-yyyy 00:00:00");
                     objdb.cmdExecuteNonQuery(string.Format("DELETE FROM EMAILALERTQUEUE WHERE CAST(CONVERT(DATE,SRDATETIME,101) AS DATETIME)<CAST(CONVERT(DATE,'{0}',101) AS DATETIME)", DelDate));
-
+                    }
+                    finally
+                    {
                     objdb.closeConnection();
                     objdb.Dispose();
+                    }
                     FillGrid();
                     UPMainTabs.Update();
                 }
@@ -137,8 +142,9 @@ namespace EvlaVia
                 string strfileName = "";
 
                 using (MemoryStream output = new MemoryStream())
+                using (PrintingSystem ps = new PrintingSystem())
+                using (PrintableComponentLink link = new PrintableComponentLink(ps))
                 {
-                    PrintableComponentLink link = new PrintableComponentLink(new PrintingSystem());
                     link.Component = exporter;
                     link.Margins.Left = link.Margins.Right = 50;
 
@@ -198,6 +204,8 @@ namespace EvlaVia
             cd.DispositionType = type;
             response.AddHeader("Content-Disposition", cd.ToString());
             response.BinaryWrite(filearray);
+            response.Flush();
+            response.SuppressContent = true;
             HttpContext.Current.ApplicationInstance.CompleteRequest();
         }
 
