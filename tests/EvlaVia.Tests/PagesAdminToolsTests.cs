@@ -69,6 +69,25 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void RecipientsTypedWithACommaAndASpaceAreSavedWithTheAlertFlags()
+        {
+            Login();
+            string form = http.GetStringAsync(site.Url + "EmailConfiguaration.aspx").Result;
+            try
+            {
+                // export left off with no count: the flags after it are still saved
+                Post("EmailConfiguaration.aspx", form, new Dictionary<string, string> {
+                    { "__EVENTARGUMENT", "btnApply" }, { "txtTO", "ops@example.org, audit@example.org" }, { "txtExpDocCount", "" }, { "chkAlertServiceDown", "chkAlertServiceDown" } });
+                Assert.Equal("ops@example.org, audit@example.org", Sql("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME = 'EMAILTO'"));
+                Assert.Equal("True", Sql("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME = 'SERVICEDOWN'"));
+            }
+            finally
+            {
+                Sql("UPDATE SERVERSETTINGS SET TAGVAL = CASE TAGNAME WHEN 'EMAILTO' THEN '' ELSE 'False' END, TAGPARAM = CASE TAGNAME WHEN 'DOCEXPORT' THEN '100' ELSE TAGPARAM END WHERE TAGNAME IN ('EMAILTO', 'SERVICEDOWN', 'DOCEXPORT')");
+            }
+        }
+
+        [Fact]
         public void WithTwoFactorSignInTheLoginAsksForTheCode()
         {
             Sql("UPDATE SERVERSETTINGS SET TAGVAL = 'TRUE' WHERE TAGNAME = '2FA_ENABLE'");

@@ -491,7 +491,7 @@ namespace EvlaVia
 
                 for (int I = 0; I <= MailIdArray.Count() - 1; I++)
                 {
-                    if (!Regex.Match(MailIdArray[I], "^([\\w-]+\\.)*?[\\w-]+@[\\w-]+\\.([\\w-]+\\.)*?[\\w]+$").Success)
+                    if (!Regex.Match(MailIdArray[I].Trim(), "^([\\w-]+\\.)*?[\\w-]+@[\\w-]+\\.([\\w-]+\\.)*?[\\w]+$").Success)
                     {
                         System.Web.UI.ScriptManager.RegisterClientScriptBlock(Page, Page.GetType(), "", string.Format("alert(\"" + Resources.messages.LC7 + "\\n{0}\");", ""), true);
                         txtTO.Focus();
@@ -533,9 +533,9 @@ namespace EvlaVia
                 }
                 else
                 {
-                    // The count is converted even when export is off. An empty or non-numeric
-                    // count then throws here, and the catch reports it.
-                    if (!UpdateAlertFlag("DOCEXPORT", chkAlertExport.Checked.ToString(), Convert.ToInt32(txtExpDocCount.Text)))
+                    // With export off, an empty or non-numeric count is stored as empty instead
+                    // of being converted.
+                    if (!UpdateAlertFlag("DOCEXPORT", chkAlertExport.Checked.ToString(), Regex.IsMatch(txtExpDocCount.Text.Trim(), @"^\d+$") ? (object)Convert.ToInt32(txtExpDocCount.Text.Trim()) : DBNull.Value))
                     {
                         chkAlertExport.Focus();
                         blnerror = true;
@@ -617,6 +617,7 @@ namespace EvlaVia
         protected void btnSaveSMTP_Click()
         {
             bool blnTASKTT = false;
+            bool blnFirstSetup = false;
             try
             {
                 if (btnSaveSMTP.Text ==Resources.Resource.ButtonCaptionApply)
@@ -638,8 +639,11 @@ namespace EvlaVia
                         {
                             // The host is read before it is overwritten below; afterwards, the
                             // earlier "-1" could no longer be detected.
-                            if (DB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='SMTPHOST'").ToString() == "-1")
+                            string strOldHost = DB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='SMTPHOST'").ToString();
+                            if (strOldHost == "-1")
                                 blnTASKTT = true;
+                            // A fresh install keeps the host empty (DEFAULTEFORMS.sql).
+                            blnFirstSetup = blnTASKTT || strOldHost == "";
 
 
                             if (!UpdateAlertFlag("SMTPHOST", txtSMTPName.Text.Trim(), DBNull.Value))
@@ -717,7 +721,7 @@ namespace EvlaVia
                         // Refreshed before the enable step, so SMTPSettings already holds the new
                         // host.
                         RefreshEmailAlertFlags();
-                        if (!chkEnableEmailAlerts.Checked)
+                        if (blnFirstSetup && !chkEnableEmailAlerts.Checked)
                         {
                             // Both flags are stored as the master switch's value, which is true
                             // here, so a first server setup turns on client-side alerts as well.
