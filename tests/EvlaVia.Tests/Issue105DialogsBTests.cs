@@ -43,6 +43,22 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void AFileAttachedToAJobIsKeptWhenAUserIsTakenOffItsList()
+        {
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00011301', 'agenda130.txt', '', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x74657874, 'N')");
+            LoginToExplorer();
+            const string page = "EmailSender.aspx?MODE=ADD&ID=0";
+            string job = Post(page, Get(page), "__EVENTARGUMENT", "NewFolder##FD00000001#Contracts");
+            job = Post(page, job, "__EVENTARGUMENT", "FILLINDEX##PF0004", "cmbRuleProfile", "PF0004");
+            job = Post(page, job, "__EVENTARGUMENT", "NewFile::FL00011301::agenda130.txt");   // the file picked to attach
+            job = Post(page, job, "__EVENTARGUMENT", "AddUser::UR0001::Administrator::Administrator::STEPPARTICIPANTS");
+            job = Post(page, job, "__EVENTARGUMENT", "AddUser::UR0002::Clerk::Clerk::STEPPARTICIPANTS");
+            job = Post(page, job, "__EVENTARGUMENT", "RemoveItem##STEPPARTICIPANTS##UR0002");   // the user's remove button
+            Post(page, job, new Dictionary<string, string> { { "__EVENTARGUMENT", "Save##" }, { "txtJobName", "Reminders 130" }, { "txtFromEmail", "admin@corp.test" }, { "txtTo", "boss@corp.test" }, { "cmbRuleProfile", "PF0004" }, { "cmbRuleBaseDate", "PR0043" }, { "tmTime", "10:30" }, { "cmbInterval", "1" } });
+            Assert.Equal("FL00011301", Sql("SELECT A.ATTACHMENTID FROM EMAILJOBATTACHMENTS A JOIN EMAILJOBCONFIGURATION C ON C.JOBID = A.JOBID WHERE C.JOBNAME = 'Reminders 130'"));
+        }
+
+        [Fact]
         public void AListIndexTakesItsValuesFromAColumnOfACsvFile()
         {
             LoginToExplorer();

@@ -77,7 +77,7 @@ namespace EvlaVia
                             Mode = EmailFileOpenMode.ADD;
                         else
                             Mode = EmailFileOpenMode.EDIT;
-                        EmailJobId = Convert.ToInt16(Request["ID"].Trim());
+                        EmailJobId = Convert.ToInt32(Request["ID"].Trim());
 
                         ViewState["OpenMode"] = (Request["MODE"].Trim() == "ADD" ? 0 : 1);
                         ViewState["EmailJobID"] = EmailJobId.ToString();
@@ -293,7 +293,7 @@ namespace EvlaVia
                     {
                         if (Request[postEventArgumentID].Contains("RemoveItem"))
                         {
-                            ViewState["dtDoc"] = null;
+                            ViewState["dtDoc"] = AttachRefDocs.getItemSource;
                             ViewState["dtUser"] = null;
                             string Button_Id = Request[postEventArgumentID].Split(new string[] { "##" }, StringSplitOptions.None)[1];
                             string FileId = Request[postEventArgumentID].Split(new string[] { "##" }, StringSplitOptions.None)[2];
@@ -607,7 +607,7 @@ namespace EvlaVia
             }
             catch (Exception ex)
             {
-                return objEmailConfig;
+                throw;
             }
             finally
             {
@@ -701,7 +701,7 @@ namespace EvlaVia
                 }
                 if (mode == EmailFileOpenMode.EDIT)
                 {
-                    objDB.cmdExecuteNonQuery("DELETE FROM EMAILJOBATTACHMENTS WHERE JOBID='" + Convert.ToInt16(ViewState["EmailJobID"].ToString()).ToString() + "'", null, null, null, null);
+                    objDB.cmdExecuteNonQuery("DELETE FROM EMAILJOBATTACHMENTS WHERE JOBID='" + Convert.ToInt32(ViewState["EmailJobID"].ToString()).ToString() + "'", null, null, null, null);
                 }
                 if (chkAttachFiles.Checked == true)
                 {
@@ -821,11 +821,11 @@ namespace EvlaVia
                 }
                 else
                 {
-                    if (objDB.cmdExecuteScalar("SELECT CAST(CONVERT(NVARCHAR,LASTRUNDATE,101)AS NVARCHAR) FROM EMAILJOBCONFIGURATION WHERE JOBID= '" + EmailJobId.ToString() + "'", false).ToString() == "-1")
+                    if (objDB.cmdExecuteScalar("SELECT CAST(CONVERT(NVARCHAR,LASTRUNDATE,101)AS NVARCHAR) FROM EMAILJOBCONFIGURATION WHERE JOBID= '" + ViewState["EmailJobID"].ToString() + "'", false).ToString() == "-1")
                         emailjobconfig.Lastrundate = System.DBNull.Value.ToString();
                     else
                     {
-                        emailjobconfig.Lastrundate = objDB.cmdExecuteScalar("SELECT CAST(CONVERT(NVARCHAR,LASTRUNDATE,101)AS NVARCHAR) FROM EMAILJOBCONFIGURATION WHERE JOBID= '" + EmailJobId.ToString() + "'", false).ToString();
+                        emailjobconfig.Lastrundate = objDB.cmdExecuteScalar("SELECT CAST(CONVERT(NVARCHAR,LASTRUNDATE,101)AS NVARCHAR) FROM EMAILJOBCONFIGURATION WHERE JOBID= '" + ViewState["EmailJobID"].ToString() + "'", false).ToString();
                     }
                 }
 
@@ -856,7 +856,7 @@ namespace EvlaVia
 
                 paramName.Add("JOBID");
                 if (mode == EmailFileOpenMode.ADD) { paramVal.Add(DBNull.Value); }
-                else { paramVal.Add(Convert.ToInt16(ViewState["EmailJobID"].ToString())); }
+                else { paramVal.Add(Convert.ToInt32(ViewState["EmailJobID"].ToString())); }
                 dflag.Add(3);
                 dtypes.Add(SqlDbType.Int);
                 dSize.Add(4);
@@ -1202,7 +1202,7 @@ namespace EvlaVia
                 dSize.Add(1);
 
                 objDB.storeProcedureNonQuery("UPDATE_EMAILJOBTEMPLATECONFIG", paramName, paramVal, dflag, ref resOutParam, dtypes, dSize);
-                emailjobconfig.JobId = Convert.ToInt16(resOutParam[0]);
+                emailjobconfig.JobId = Convert.ToInt32(resOutParam[0]);
 
                 int flagattachment = 0;
                 for (int i = 0; i <= emailjobconfig.AttachmentFileNamePath.Count - 1; i++)
@@ -1369,7 +1369,7 @@ namespace EvlaVia
                     bool exist = false;
                     for (int i = 0; i <= dtDoc.Rows.Count - 1; i++)
                     {
-                        if(dtDoc.Rows[i]["ATTACHMENTNAME"].ToString() == "<<FILENAME>>")
+                        if(dtDoc.Rows[i]["FILENAMEPATH"].ToString() == "<<FILENAME>>")
                         {
                             exist = true;
                         }
@@ -1487,7 +1487,7 @@ namespace EvlaVia
             try
             {
                 DataTable dt = new DataTable();
-                objDB = new clsSQLDBOperation(Common.GetConnStr());
+                clsSQLDBOperation objDB = new clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
                 dt = objDB.cmdDataTable("SELECT PR.PROPERTYID,PR.PROPERTYNAME,PR.DATATYPE FROM PROFILEPROPERTIES PP, PROPERTIES PR WHERE PP.PROPERTYID=PR.PROPERTYID AND PP.PROFILEID='" + ProfileID.Replace("'", "''") + "' ORDER BY SEQUENCE");
 
@@ -1519,6 +1519,7 @@ namespace EvlaVia
                 lstIndexes.SelectedIndex = SelectedIndex;
                 lstIndexes.Items.Add("File Folder Name", "File Folder Name");
                 objDB.closeConnection();
+                objDB.Dispose();
             }
             catch (Exception ex)
             {
