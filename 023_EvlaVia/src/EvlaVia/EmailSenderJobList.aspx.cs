@@ -187,7 +187,7 @@ namespace EvlaVia
                 DataSet ds = objDB.storeProcedureDataset("GET_EMAILCONFIGURATION", alParaName, alParavalue);
                 ASPxGVProfile.DataSource = ds;
                 ASPxGVProfile.DataBind();
-                this.ViewState["dsProfile"] = dsProfile;
+                this.ViewState["dsProfile"] = ds;
             }
             catch (Exception ex)
             {
