@@ -16,6 +16,9 @@ namespace DevExpress.Web
         public DevExpress.Data.ColumnSortOrder SortOrder { get; set; }
         public int ListSourceRowIndex1 { get; set; }
         public int ListSourceRowIndex2 { get; set; }
+        internal object Row1, Row2;   // the two rows compared
+        public object GetRow1Value(string fieldName) { return ASPxGridView.Field(Row1, fieldName); }
+        public object GetRow2Value(string fieldName) { return ASPxGridView.Field(Row2, fieldName); }
     }
     public class FileUploadCompleteEventArgs : EventArgs
     {

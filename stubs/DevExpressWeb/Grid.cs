@@ -291,7 +291,7 @@ namespace DevExpress.Web
             if (col == null) return;
             Comparison<object> cmp = (a, b) =>
             {
-                var e = new CustomColumnSortEventArgs(col, Field(a, col.FieldName), Field(b, col.FieldName)) { SortOrder = col.SortOrder, ListSourceRowIndex1 = rows.IndexOf(a), ListSourceRowIndex2 = rows.IndexOf(b) };
+                var e = new CustomColumnSortEventArgs(col, Field(a, col.FieldName), Field(b, col.FieldName)) { SortOrder = col.SortOrder, ListSourceRowIndex1 = rows.IndexOf(a), ListSourceRowIndex2 = rows.IndexOf(b), Row1 = a, Row2 = b };
                 CustomColumnSort?.Invoke(this, e);
                 int r = e.Handled ? e.Result : Comparer.Default.Compare(e.Value1 is DBNull ? null : e.Value1, e.Value2 is DBNull ? null : e.Value2);
                 return col.SortOrder == DevExpress.Data.ColumnSortOrder.Descending ? -r : r;
@@ -367,7 +367,7 @@ namespace DevExpress.Web
         public Control FindHeaderTemplateControl(GridViewColumn column, string id) { GridViewHeaderTemplateContainer h; return column != null && headers.TryGetValue(column, out h) ? h.FindControl(id) : null; }
         public Control FindEditFormTemplateControl(string id) { return editForm?.FindControl(id); }
 
-        static object Field(object row, string name)
+        internal static object Field(object row, string name)
         {
             if (row == null || string.IsNullOrEmpty(name)) return null;
             if (row is DataRowView rv) return rv.Row.Table.Columns.Contains(name) ? rv[name] : null;

@@ -819,9 +819,9 @@ namespace EvlaVia
                         val2 = Convert.ToDateTime(e.Value2);
                     }
 
-                    if (GrdMain.GetRowValues(e.ListSourceRowIndex1, "ID") != null)
+                    if (e.GetRow1Value("ID") != null)
                     {
-                        if (GrdMain.GetRowValues(e.ListSourceRowIndex1, "ID").ToString().StartsWith("FD"))
+                        if (e.GetRow1Value("ID").ToString().StartsWith("FD"))
                         {
                             val1 = val1.AddYears(mdValue);
                         }
@@ -831,9 +831,9 @@ namespace EvlaVia
                         val1 = val1.AddYears(mdValue);
                     }
 
-                    if (GrdMain.GetRowValues(e.ListSourceRowIndex2, "ID") != null)
+                    if (e.GetRow2Value("ID") != null)
                     {
-                        if (GrdMain.GetRowValues(e.ListSourceRowIndex2, "ID").ToString().StartsWith("FD"))
+                        if (e.GetRow2Value("ID").ToString().StartsWith("FD"))
                         {
                             val2 = val2.AddYears(mdValue);
                         }
@@ -877,9 +877,9 @@ namespace EvlaVia
                     if (e.Value2 == null) { fVal = ""; }
                     else { fVal = e.Value2.ToString(); }
 
-                    if (GrdMain.GetRowValues(e.ListSourceRowIndex1, "ID") != null)
+                    if (e.GetRow1Value("ID") != null)
                     {
-                        if (GrdMain.GetRowValues(e.ListSourceRowIndex1, "ID").ToString().StartsWith("FD"))
+                        if (e.GetRow1Value("ID").ToString().StartsWith("FD"))
                         {
                             cVal = fDuplicate + cVal;
                         }
@@ -893,9 +893,9 @@ namespace EvlaVia
                         cVal = fDuplicate + cVal;
                     }
 
-                    if (GrdMain.GetRowValues(e.ListSourceRowIndex2, "ID") != null)
+                    if (e.GetRow2Value("ID") != null)
                     {
-                        if (GrdMain.GetRowValues(e.ListSourceRowIndex2, "ID").ToString().StartsWith("FD"))
+                        if (e.GetRow2Value("ID").ToString().StartsWith("FD"))
                         {
                             fVal = fDuplicate + fVal;
                         }
@@ -1042,12 +1042,18 @@ namespace EvlaVia
             try
             {
                 clsSQLDBOperation objDB = new clsSQLDBOperation(Common.GetConnStr());
-                objDB.OpenConnection();
-                ClsGrid clsGrid = new ClsGrid();
-                clsGrid.setColumnWidth();
-                objDB.cmdExecuteNonQuery(String.Format("UPDATE EXTERNALUSER SET LOGIN='False',SID=NULL WHERE USERID='{0}'", clsAppSetting.ApplicationSetting.UserID.Trim().Replace("'", "''")), null, null, null, null);
-                objDB.closeConnection();
-                objDB.Dispose();
+                try
+                {
+                    objDB.OpenConnection();
+                    ClsGrid clsGrid = new ClsGrid();
+                    clsGrid.setColumnWidth();
+                    objDB.cmdExecuteNonQuery(String.Format("UPDATE EXTERNALUSER SET LOGIN='False',SID=NULL WHERE USERID='{0}'", clsAppSetting.ApplicationSetting.UserID.Trim().Replace("'", "''")), null, null, null, null);
+                }
+                finally
+                {
+                    if (objDB.blnConOpen) objDB.closeConnection();
+                    objDB.Dispose();
+                }
                 clsAppSetting.ApplicationSetting = null;
                 System.Web.HttpContext.Current.Session["dtUserSetting"] = null;
                 System.Web.HttpContext.Current.Session.RemoveAll();
@@ -1254,13 +1260,21 @@ namespace EvlaVia
 
         private String ZipAllFiles(String FolderId)
         {
-
+            ICSharpCode.SharpZipLib.Zip.ZipOutputStream zipStream = null;
             try
             {
                 objDB = new clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
-
-                String FolderName = (String)objDB.cmdExecuteScalar("SELECT FOLDERNAME FROM FOLDERSTRUCTURE WHERE FOLDERID='" + FolderId.Replace("'", "''") + "'");
+                String FolderName;
+                try
+                {
+                    FolderName = (String)objDB.cmdExecuteScalar("SELECT FOLDERNAME FROM FOLDERSTRUCTURE WHERE FOLDERID='" + FolderId.Replace("'", "''") + "'");
+                }
+                finally
+                {
+                    objDB.closeConnection();
+                    objDB.Dispose();
+                }
                 // File/Folder name
                 string nFileName = string.Empty;
                 nFileName = FolderName + "_" + DateTime.Now.ToString().Replace("/", "_");
@@ -1273,7 +1287,7 @@ namespace EvlaVia
 
                 string zipFilePath = Server.MapPath("Temp/" + cUserIDPath + nFileName + ".zip");
 
-                ICSharpCode.SharpZipLib.Zip.ZipOutputStream zipStream = new ICSharpCode.SharpZipLib.Zip.ZipOutputStream(File.Create(zipFilePath));
+                zipStream = new ICSharpCode.SharpZipLib.Zip.ZipOutputStream(File.Create(zipFilePath));
                 string strFilePath = string.Empty;
 
                 int sourceBytes = 0;
@@ -1347,6 +1361,11 @@ namespace EvlaVia
             }
             catch (Exception ex)
             {
+                if (zipStream != null)
+                {
+                    try { zipStream.Close(); }
+                    catch (Exception) { }
+                }
                 Common.Error_Display(ex);
                 return "";
             }
@@ -1430,6 +1449,7 @@ namespace EvlaVia
                     switch (fileType)
                     {
                         case ViewerType.PDF:
+                            if (Session["PREVFILENAME"] == null) break;
                             divnoprev.Visible = false; divmaxpdflimit.Visible = false;
                             if (Session["PREVFILENAME"].ToString().ToUpper(Common.getculture()).EndsWith(".PDF"))
                             {
@@ -1487,6 +1507,7 @@ namespace EvlaVia
                     switch (fileType)
                     {
                         case ViewerType.PDF:
+                            if (Session["PREVFILENAME"] == null) break;
                             divnoprev.Visible = false; divmaxpdflimit.Visible = false;
                             if (Session["PREVFILENAME"].ToString().ToUpper(Common.getculture()).EndsWith(".PDF"))
                             {
