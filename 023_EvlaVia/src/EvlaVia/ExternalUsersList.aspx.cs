@@ -98,7 +98,7 @@ namespace EvlaVia
                         {
                             if (gvList.Selection.IsRowSelected(i))
                             {
-                                int FocusedFid = (((int)(gvList.GetRowValues(i, "FOLDERID"))));
+                                string FocusedFid = Convert.ToString(gvList.GetRowValues(i, "FOLDERID"));
                                 btnRemove.ClientEnabled = true;
                             }
                         }
@@ -246,7 +246,7 @@ namespace EvlaVia
                             {
                                 struid = (string)Session["struid"];
 
-                                if (txtUser.Text.ToString().Trim().ToUpper(Cl_En) != UserName.ToUpper(Cl_En))
+                                if (Convert.ToString(ViewState["OrigUserName"]).Trim().ToUpper(Cl_En) != UserName.ToUpper(Cl_En))
                                 {
                                     if (DB.cmdExecuteScalar("SELECT USERNAME FROM EXTERNALUSER WHERE UPPER(USERNAME)='" + UserName.Trim().ToUpper().Replace("'", "''") + "' AND DELFLAG='1'").ToString() != "-1")
                                     {
@@ -604,7 +604,7 @@ namespace EvlaVia
             try
             {
                 string strrights = "";
-                string[] RightString = new string[100];
+                string[] RightString = new string[gvList.VisibleRowCount];
 
                 GridViewDataColumn cBLLRead = gvList.Columns["UREAD"] as GridViewDataColumn;
                 GridViewDataColumn cBLLFile = gvList.Columns["UNEWFILE"] as GridViewDataColumn;
@@ -649,7 +649,7 @@ namespace EvlaVia
             }
             catch (Exception Ex)
             {
-
+                throw;
             }
         }
 
@@ -683,6 +683,7 @@ namespace EvlaVia
                 }
                 ds = DB.storeProcedureDataset("GETEXTUSERDATA", arrparam, Arrval);
                 txtUser.Text = ds.Tables[0].Rows[0]["USERNAME"].ToString();
+                ViewState["OrigUserName"] = txtUser.Text;
                 txtFName.Text = ds.Tables[0].Rows[0]["FULLNAME"].ToString();
                 txtDesc.Text = ds.Tables[0].Rows[0]["USERDESC"].ToString();
                 txtPswd.Text = ModMain.DecryptStringWeb(ds.Tables[0].Rows[0]["PASSWARD"].ToString(), "");
