@@ -48,11 +48,15 @@ namespace EvlaVia
                 trvCount.DataBind();
 
                 CustomizeTree();
-                objDB.closeConnection();
             }
             catch (Exception ex)
             {
                 Common.Error_Display(ex);
+            }
+            finally
+            {
+                if (objDB != null)
+                    objDB.closeConnection();
             }
         }
          private System.Collections.ArrayList arrSecurity = new System.Collections.ArrayList();
@@ -150,16 +154,24 @@ namespace EvlaVia
                             objDB.OpenConnection();
 
                             byte[] sDocument = (byte[])objDB.cmdExecuteScalar("SELECT ICON FROM ICONMASTER WHERE ICONID=" + Convert.ToInt32(row["ICON"]), false);
-                            FileStream fs = new FileStream(HttpContext.Current.Server.MapPath("images\\Folder\\" + row["ICON"].ToString() + ".png"), FileMode.Create);
-                            fs.Seek(0, SeekOrigin.Begin);
-                            fs.Write(sDocument, 0, sDocument.Length);
-                            fs.Close();
+                            if (sDocument == null || sDocument.Length == 0)
+                                throw new IOException("Icon data not found.");
+                            using (FileStream fs = new FileStream(HttpContext.Current.Server.MapPath("images\\Folder\\" + row["ICON"].ToString() + ".png"), FileMode.Create))
+                            {
+                                fs.Seek(0, SeekOrigin.Begin);
+                                fs.Write(sDocument, 0, sDocument.Length);
+                                fs.Close();
+                            }
                             row["ICONPATH"] = "images/Folder/" + row["ICON"].ToString() + ".png";
-                            objDB.closeConnection();
                         }
                         catch (Exception)
                         {
                             row["ICONPATH"] = "images/Folder/1.png";
+                        }
+                        finally
+                        {
+                            if (objDB != null)
+                                objDB.closeConnection();
                         }
                     }
                 }
