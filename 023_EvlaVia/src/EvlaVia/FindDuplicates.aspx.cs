@@ -90,8 +90,15 @@ namespace EvlaVia
 
 
                         objDB.OpenConnection();
-                        objDB.storeProcedureDataset("FIND_DUPLICATES", ref ds, arrParam, arrValue,null,null);
-                        objDB.closeConnection();
+                        try
+                        {
+                            objDB.storeProcedureDataset("FIND_DUPLICATES", ref ds, arrParam, arrValue,null,null);
+                        }
+                        finally
+                        {
+                            objDB.closeConnection();
+                            objDB.Dispose();
+                        }
 
                         dt = new System.Data.DataTable();
                         dt.Columns.Add("FID");
@@ -109,7 +116,7 @@ namespace EvlaVia
                         {
                             for (int iIndex = 0; iIndex <= ds.Tables[0].Rows.Count - 1; iIndex++)
                             {
-                                if (clsAppSetting.ApplicationSetting.UserID != ds.Tables[0].Rows[iIndex]["OWNERID"])
+                                if (clsAppSetting.ApplicationSetting.UserID.ToString() != ds.Tables[0].Rows[iIndex]["OWNERID"].ToString())
                                 {
                                     DataRow[] drTemp = ds.Tables[1].Select("SECURITYID='" + ds.Tables[0].Rows[iIndex]["SECURITYID"] + "'");
                                     if (!(Common.FileFolderRight(ds.Tables[0].Rows[iIndex]["SECURITYID"].ToString(), ds.Tables[0].Rows[iIndex]["OWNERID"].ToString(), RIGHT.LIST, null, drTemp)))
@@ -170,7 +177,7 @@ namespace EvlaVia
                         string[] selectedItems = str[0].ToString().Split(new string[] { "," }, StringSplitOptions.None);
                         DeleteFileFolder(selectedItems);
                         ScriptManager.RegisterClientScriptBlock(this, this.GetType(),
-                          "alert", "__doPostBack('<%=upFindDuplicate.ClientID %>', 'FIND');", true);
+                          "alert", "__doPostBack('" + upFindDuplicate.ClientID + "', 'FIND');", true);
 
                     }
 
@@ -547,9 +554,9 @@ namespace EvlaVia
 
 
 
-                    if (grdDuplicateFiles.GetRowValues(e.ListSourceRowIndex1, "FID") != null)
+                    if (e.GetRow1Value("FID") != null)
                     {
-                        if (grdDuplicateFiles.GetRowValues(e.ListSourceRowIndex1, "FID").ToString().StartsWith("FD"))
+                        if (e.GetRow1Value("FID").ToString().StartsWith("FD"))
                         {
                             Value1 = Value1Place + Value1;
                         }
@@ -565,9 +572,9 @@ namespace EvlaVia
 
 
 
-                    if (grdDuplicateFiles.GetRowValues(e.ListSourceRowIndex2, "FID") != null)
+                    if (e.GetRow2Value("FID") != null)
                     {
-                        if (grdDuplicateFiles.GetRowValues(e.ListSourceRowIndex2, "FID").ToString().StartsWith("FD"))
+                        if (e.GetRow2Value("FID").ToString().StartsWith("FD"))
                         {
                             Value2 = Value1Place + Value2;
                         }
