@@ -122,7 +122,7 @@ namespace EvlaVia
                         DataRow[] drow = null;
                         try
                         {
-                            if (gdFlag.VisibleRowCount >= 0)
+                            if (gdFlag.VisibleRowCount > 0)
                             {
                                 stri = gdFlag.GetRowValues(gdFlag.FocusedRowIndex, "FLAGID").ToString().Replace("'", "''");
                                 strFlagimgid = gdFlag.GetRowValues(gdFlag.FocusedRowIndex, "FLAGIMAGEID").ToString();
