@@ -229,6 +229,8 @@ namespace EvlaVia
                         objDB = new clsSQLDBOperation(Common.GetConnStr());
                         objDB.OpenConnection();
 
+                        try
+                        {
                         switch (Request["FLAGID"])
                         {
                             case null:
@@ -254,6 +256,11 @@ namespace EvlaVia
 
                                 Flg.SaveFlag(SaveMode.Update, ref _iRetVal);
                                 break;
+                        }
+                        }
+                        finally
+                        {
+                            objDB.closeConnection();
                         }
 
                         //Close the form
@@ -309,7 +316,14 @@ namespace EvlaVia
             objDB = new clsSQLDBOperation(Common.GetConnStr());
             objDB.OpenConnection();
 
-            dtOwner = objDB.cmdDataTable("SELECT USERID,USERNAME + ' [' + FULLNAME + ']' USERNAME FROM USERMASTER WHERE DELFLAG='1' AND READONLYUSER=0 AND ACTIVE='1' ORDER BY USERNAME ASC");
+            try
+            {
+                dtOwner = objDB.cmdDataTable("SELECT USERID,USERNAME + ' [' + FULLNAME + ']' USERNAME FROM USERMASTER WHERE DELFLAG='1' AND READONLYUSER=0 AND ACTIVE='1' ORDER BY USERNAME ASC");
+            }
+            finally
+            {
+                objDB.closeConnection();
+            }
 
             DataRow dRow = dtOwner.NewRow();
             dRow["USERID"] = "";
@@ -371,6 +385,11 @@ namespace EvlaVia
             catch (Exception ex)
             {
                 Common.Error_Display(ex);
+            }
+            finally
+            {
+                if (objDB != null)
+                    objDB.closeConnection();
             }
         }
         public DataTable MakeSecurityTable()
