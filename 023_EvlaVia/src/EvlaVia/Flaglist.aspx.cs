@@ -48,7 +48,7 @@ namespace EvlaVia
                     }
                     else if (Request[postEventArgumentID] == "Delete")
                     {
-                        if (gdFlag.VisibleRowCount >= 0)
+                        if (gdFlag.VisibleRowCount > 0)
                         {
                             DataRow[] dr = default(DataRow[]);
                             JalraVex.Flag objFlag = new JalraVex.Flag();
