@@ -129,7 +129,7 @@ namespace EvlaVia
                             DataRow drUploadFile = dtUploadFiles.Rows.Find(strUploadQueueID);
                             FileDescription = drUploadFile["FILEDESCRIPTION"].ToString();
                             FileSectionID = drUploadFile["FILESECTION"].ToString();
-                            drUploadFile["UPLOADSTATUS"] = "1";
+                            drUploadFile["UPLOADSTATUS"] = "2";
 
                             param1.Add("PROFILEID");
                             data.Add(ProfileID);
@@ -203,6 +203,7 @@ namespace EvlaVia
                             }
 
                             objSql.storeProcedureNonQuery("UPDATE_PROFILE_PROPERTY", param1, data, type, ref output, Types, Length);
+                            drUploadFile["UPLOADSTATUS"] = "1";
 
                             FillImportFilesGrid();
                             UPFiles.Update();                         
@@ -210,6 +211,8 @@ namespace EvlaVia
                         catch (Exception ex)
                         {
                             Common.Error_Display(ex);
+                            FillImportFilesGrid();
+                            UPFiles.Update();
                         }
                         finally
                         {
@@ -305,7 +308,7 @@ namespace EvlaVia
                             {
                                 string[] multipleDest = e.Message.Split('?');
                                 int j = 0;
-                                for (; i < multipleDest.Length - 1; i++)
+                                for (; j < multipleDest.Length - 1; j++)
                                 {
                                     DataRow drRow = dtResult.NewRow();
                                     drRow["ID"] = multipleDest[j].Split('#')[1];
@@ -313,7 +316,7 @@ namespace EvlaVia
                                     string[] strPaths = strPath.Split('>');
                                     drRow["NAME"] = System.IO.Path.GetFileName(strPaths[1]);
                                     drRow["PATH"] = strPaths[1];
-                                    drRow["DISCRIPTION"] = multipleDest[i].Split('#')[0];
+                                    drRow["DISCRIPTION"] = multipleDest[j].Split('#')[0];
 
                                     dtResult.Rows.Add(drRow);
                                 }
