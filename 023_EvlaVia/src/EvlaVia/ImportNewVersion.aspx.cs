@@ -148,8 +148,14 @@ namespace EvlaVia
                     iSize.Add(255);
 
                     objDB.OpenConnection();
-                    objDB.storeProcedureNonQuery("IMPORTNEWFILEVERSION", strParamName, strParamValue, ParamType, ref errMessage, SQLDataType, iSize);
-                    objDB.closeConnection();
+                    try
+                    {
+                        objDB.storeProcedureNonQuery("IMPORTNEWFILEVERSION", strParamName, strParamValue, ParamType, ref errMessage, SQLDataType, iSize);
+                    }
+                    finally
+                    {
+                        objDB.closeConnection();
+                    }
                 }
                 else
                 {
@@ -161,6 +167,14 @@ namespace EvlaVia
             catch (Exception ex)
             {
                 Common.Error_Display(ex);
+            }
+            finally
+            {
+                String strTempPath = Server.MapPath("~/Upload/" + strTempName);
+                if (File.Exists(strTempPath))
+                {
+                    File.Delete(strTempPath);
+                }
             }
         }
     }
