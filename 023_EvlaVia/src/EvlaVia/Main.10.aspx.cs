@@ -35,8 +35,8 @@ namespace EvlaVia
             {
                 ViewerType doctype = ViewerType.Unknown;
                 // The resize branch relies on Session["doctype"] and Session["PREVFILENAME"] from
-                // an earlier load. For the PDF type, PREVFILENAME is read without a null check, so
-                // if it has been cleared the exception goes to the outer catch.
+                // an earlier load. For the PDF type, nothing is resized if PREVFILENAME has been
+                // cleared.
                 if (e.Parameter == "RESIZEBROWSER##")
                 {
                     if (Session["doctype"] != null)
@@ -51,6 +51,8 @@ namespace EvlaVia
                         // Keep this test the same as the one in the load branch, or a resize will
                         // show the other viewer.
                         case ViewerType.PDF:
+                            if (Session["PREVFILENAME"] == null)
+                                break;
                             if (Session["PREVFILENAME"].ToString().ToUpper(Common.getculture()).EndsWith(".PDF"))
                             {
                                 divnoprev.Visible = false;
@@ -140,8 +142,8 @@ namespace EvlaVia
                     switch (doctype)
                     {
                         case ViewerType.PDF:
-                            // This branch checks PREVFILENAME for null, but the RESIZEBROWSER
-                            // branch above does not.
+                            // This branch checks PREVFILENAME for null, as the RESIZEBROWSER
+                            // branch above does.
                             if (Session["PREVFILENAME"] != null)
                             {
                                 if (Session["PREVFILENAME"].ToString().ToUpper(Common.getculture()).EndsWith(".PDF"))
@@ -338,9 +340,11 @@ namespace EvlaVia
                                     {
                                         double docsz = Convert.ToDouble(dtdocsize.Rows[0]["FILESIZE"].ToString());
                                         double maxpdfsz = 0;
-                                        // A second connection is opened and objDB now points to
-                                        // it. The first one is never closed, and the finally block
-                                        // closes only this later object.
+                                        // The first connection is closed and a second one is
+                                        // opened, and objDB now points to it. The finally block
+                                        // closes this later object.
+                                        objDB.closeConnection();
+                                        objDB.Dispose();
                                         objDB = new clsSQLDBOperation(Common.GetConnStr());
                                         objDB.OpenConnection();
                                         try
