@@ -328,10 +328,12 @@ namespace EvlaVia
                             try
                             {
                                 byte[] iconBytes = (byte[])objDB.cmdExecuteScalar("SELECT ICON FROM ICONMASTER WHERE ICONID=" + Convert.ToInt32(drw["ICONID"]), false);
-                                System.IO.FileStream fsIcon = new System.IO.FileStream(Server.MapPath("images\\Folder\\" + drw["ICONID"].ToString() + ".png"), System.IO.FileMode.Create);
-                                fsIcon.Seek(0, System.IO.SeekOrigin.Begin);
-                                fsIcon.Write(iconBytes, 0, iconBytes.Length);
-                                fsIcon.Close();
+                                using (System.IO.FileStream fsIcon = new System.IO.FileStream(Server.MapPath("images\\Folder\\" + drw["ICONID"].ToString() + ".png"), System.IO.FileMode.Create))
+                                {
+                                    fsIcon.Seek(0, System.IO.SeekOrigin.Begin);
+                                    fsIcon.Write(iconBytes, 0, iconBytes.Length);
+                                    fsIcon.Close();
+                                }
                                 drw["ICON"] = drw["ICONID"].ToString() + ".png";
                             }
                             catch (Exception)
@@ -491,18 +493,24 @@ namespace EvlaVia
             DBOperation.clsSQLDBOperation objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
             objDB.OpenConnection();
 
-            DataTable dt = objDB.cmdDataTable("SELECT [TOKENID] , [STATUS] FROM [dbo].[SIGNREQUEST_HISTORY] WHERE TOKENID='" + (tokenid ?? "").Replace("'", "''") + "'");
-            if (dt.Rows.Count > 0)
+            try
             {
-                ret = dt.Rows[0]["STATUS"].ToString();
+                DataTable dt = objDB.cmdDataTable("SELECT [TOKENID] , [STATUS] FROM [dbo].[SIGNREQUEST_HISTORY] WHERE TOKENID='" + (tokenid ?? "").Replace("'", "''") + "'");
+                if (dt.Rows.Count > 0)
+                {
+                    ret = dt.Rows[0]["STATUS"].ToString();
+                }
+                else
+                {
+                    ret = "FAILURE";
+                }
+                dt.Dispose();
             }
-            else
+            finally
             {
-                ret = "FAILURE";
+                objDB.closeConnection();
+                objDB.Dispose();
             }
-            dt.Dispose();
-            objDB.closeConnection();
-            objDB.Dispose();
             return ret;
         }
 
@@ -523,6 +531,7 @@ namespace EvlaVia
             System.Collections.ArrayList aFind = new System.Collections.ArrayList();
             System.Collections.ArrayList aFindLen = new System.Collections.ArrayList();
 
+            DBOperation.clsSQLDBOperation objDB = null;
             try
             {
                 if (clsAppSetting.ApplicationSetting.IsAdmin == true)
@@ -530,7 +539,7 @@ namespace EvlaVia
                     return "T";
                 }
 
-                DBOperation.clsSQLDBOperation objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
+                objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
                 clmnNms = new System.Collections.ArrayList();
                 clmnVls = new System.Collections.ArrayList();
@@ -561,6 +570,11 @@ namespace EvlaVia
             catch (Exception e1)
             {
                 ret = "F";
+                if (objDB != null)
+                {
+                    objDB.closeConnection();
+                    objDB.Dispose();
+                }
             }
             finally
             {
@@ -639,6 +653,11 @@ namespace EvlaVia
             catch (Exception e1)
             {
                 ret = "F";
+                if (objDB != null)
+                {
+                    objDB.closeConnection();
+                    objDB.Dispose();
+                }
             }
             finally
             {
@@ -655,18 +674,24 @@ namespace EvlaVia
             DBOperation.clsSQLDBOperation objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
             objDB.OpenConnection();
 
-            DataTable dt = objDB.cmdDataTable("SELECT CRID, USERID, CRTNO, CRTFILE, PFXFILE, PASSWORD, EXPIRY, COMMONNAME, EMAIL_ADD, STATUS FROM CERTIFICATES WHERE USERID ='" + (UserID ?? "").Replace("'", "''") + "' AND STATUS=0");
-            if (dt.Rows.Count > 0)
+            try
             {
-                ret = "SUCCESS";
+                DataTable dt = objDB.cmdDataTable("SELECT CRID, USERID, CRTNO, CRTFILE, PFXFILE, PASSWORD, EXPIRY, COMMONNAME, EMAIL_ADD, STATUS FROM CERTIFICATES WHERE USERID ='" + (UserID ?? "").Replace("'", "''") + "' AND STATUS=0");
+                if (dt.Rows.Count > 0)
+                {
+                    ret = "SUCCESS";
+                }
+                else
+                {
+                    ret = "No digital certificate created for this user. A document cannot be signed without a user digital certificate.Please contact your administrator for your digital certificate.";
+                }
+                dt.Dispose();
             }
-            else
+            finally
             {
-                ret = "No digital certificate created for this user. A document cannot be signed without a user digital certificate.Please contact your administrator for your digital certificate.";
+                objDB.closeConnection();
+                objDB.Dispose();
             }
-            dt.Dispose();
-            objDB.closeConnection();
-            objDB.Dispose();
             return ret;
         }
     }
