@@ -71,6 +71,29 @@ namespace EvlaVia.Tests
             Assert.Equal("Carl C. Clerk", Sql("SELECT NAME FROM SIGNATURE WHERE SIGNID = '" + ids[0] + "'"));
         }
 
+        [Fact]
+        public void ADrawnJpegSignatureIsStoredAsAPngAndInitialsWithoutAnImageAreSavedToo()
+        {
+            LoginToExplorer();
+            string jpeg = "data:image/jpeg;base64,/9j/4AAQSkZJRgABAQEASABIAAD/2wBDAP//////////////////////////////////////////////////////////////////////////////////////wgALCAABAAEBAREA/8QAFBABAAAAAAAAAAAAAAAAAAAAAP/aAAgBAQABPxA=";
+            string body = "{\"strparam\":\"Dana Drawn\u2660Acme\u2660Clerk\u2660d@example.org\u26600\u2660Arial\u266012\u2660\u2660DD\u2660\u2660UR0031\",\"images\":\"" + jpeg + "\u2660\u2660AQID\u2660BAUG\"}";
+            string answer = http.PostAsync(site.Url + "Main.aspx/SaveSignaturetoDB", new StringContent(body, Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Result;
+            Assert.Matches("SG\\d{8}\u2660SG\\d{8}", Regex.Unescape(answer));
+            byte[] png = (byte[])Sql("SELECT IMAGEFILE FROM SIGNATURE WHERE USERID = 'UR0031' AND USEDFOR = 'WEB_SIGN'");
+            Assert.Equal("89504E47", System.BitConverter.ToString(png, 0, 4).Replace("-", ""));   // a PNG alone, not the JPEG with a PNG after it
+            Assert.Equal("Dana Drawn", Sql("SELECT SIGN_TEXT FROM SIGNATURE WHERE USERID = 'UR0031' AND USEDFOR = 'WEB_SIGN'"));
+            Assert.Equal(System.DBNull.Value, Sql("SELECT IMAGEFILE FROM SIGNATURE WHERE USERID = 'UR0031' AND USEDFOR = 'WEB_INITIAL'"));
+        }
+
+        [Fact]
+        public void TheOwnerOfASignedDocumentMayUndoItsCheckOutWhenThePageSendsThePlaceholderUser()
+        {
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, DOCUMENT, FILEDELETEFLAG) VALUES ('FL13000001', 'deed.pdf', 'FD00000001', GETDATE(), GETDATE(), 'UR0002', 1, 0x41, 'N')");
+            var clerk = Session("CLERK");
+            string answer = clerk.PostAsync(site.Url + "Main.aspx/CheckRightsUndo_SignDoc", new StringContent("{\"FileID\":\"FL13000001\",\"userid\":\"000000\"}", Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Result;
+            Assert.Equal("{\"d\":\"\"}", answer);
+        }
+
         static int Rows(string html) { return Regex.Matches(html, "data-field=\"FILEFOLDERNAME\"").Count; }
 
         [Fact]

@@ -53,9 +53,12 @@ namespace EvlaVia
             {
                 MemoryStream imagestreamd = new MemoryStream(Convert.FromBase64String(arr[0].ToString().Replace("data:image/jpeg;base64,", "")));
                 imagestreamd.Position = 0;
-                System.Drawing.Image returnImaged = System.Drawing.Image.FromStream(imagestreamd);
-                returnImaged.Save(imagestreamd, System.Drawing.Imaging.ImageFormat.Png);
-                p = imagestreamd.ToArray();
+                using (System.Drawing.Image returnImaged = System.Drawing.Image.FromStream(imagestreamd))
+                using (MemoryStream pngstream = new MemoryStream())
+                {
+                    returnImaged.Save(pngstream, System.Drawing.Imaging.ImageFormat.Png);
+                    p = pngstream.ToArray();
+                }
                 imagestreamd.Close();
                 imagestreamd = null;
             }
@@ -68,9 +71,12 @@ namespace EvlaVia
             {
                 MemoryStream imagestreamd = new MemoryStream(Convert.FromBase64String(arr[1].ToString().Replace("data:image/jpeg;base64,", "")));
                 imagestreamd.Position = 0;
-                System.Drawing.Image returnImaged = System.Drawing.Image.FromStream(imagestreamd);
-                returnImaged.Save(imagestreamd, System.Drawing.Imaging.ImageFormat.Png);
-                ip = imagestreamd.ToArray();
+                using (System.Drawing.Image returnImaged = System.Drawing.Image.FromStream(imagestreamd))
+                using (MemoryStream pngstream = new MemoryStream())
+                {
+                    returnImaged.Save(pngstream, System.Drawing.Imaging.ImageFormat.Png);
+                    ip = pngstream.ToArray();
+                }
                 imagestreamd.Close();
                 imagestreamd = null;
             }
@@ -80,6 +86,8 @@ namespace EvlaVia
             byte[] ifinal = Convert.FromBase64String(arr[3].ToString().Replace("data:image/png;base64,", ""));
             int imageArray;
             DBOperation.clsSQLDBOperation aDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
+            try
+            {
             aDB.OpenConnection();
             ArrayList param_name = new ArrayList();
             ArrayList param_value = new ArrayList();
@@ -116,12 +124,12 @@ namespace EvlaVia
             param_type.Add(System.Data.SqlDbType.NVarChar);
             param_size.Add(30);
             param_name.Add("IMAGEFILE");
-            param_value.Add(p);
-            param_size.Add(p.Length);
+            param_value.Add(p != null ? (object)p : DBNull.Value);
+            param_size.Add(p == null ? 0 : p.Length);
             param_direction.Add(1);
             param_type.Add(System.Data.SqlDbType.VarBinary);
             param_name.Add("SIGN_TEXT");
-            if (param[7] == "") { param_value.Add(""); param_size.Add(1); } else { param_value.Add(param[0].Trim()); param_size.Add(param[0].Trim().Length); }
+            if (param[0] == "") { param_value.Add(""); param_size.Add(1); } else { param_value.Add(param[0].Trim()); param_size.Add(param[0].Trim().Length); }
             param_direction.Add(1);
             param_type.Add(System.Data.SqlDbType.NVarChar);
             param_name.Add("FONT");
@@ -222,8 +230,8 @@ namespace EvlaVia
             param_type.Add(System.Data.SqlDbType.NVarChar);
             param_size.Add(30);
             param_name.Add("IMAGEFILE");
-            param_value.Add(ip);
-            param_size.Add(ip.Length);
+            param_value.Add(ip != null ? (object)ip : DBNull.Value);
+            param_size.Add(ip == null ? 0 : ip.Length);
             param_direction.Add(1);
             param_type.Add(System.Data.SqlDbType.VarBinary);
             param_name.Add("SIGN_TEXT");
@@ -299,6 +307,12 @@ namespace EvlaVia
             param_size.Clear();
             ret_value.Clear();
             return ret;
+            }
+            finally
+            {
+                aDB.closeConnection();
+                aDB.Dispose();
+            }
         }
         #endregion
 
@@ -314,16 +328,17 @@ namespace EvlaVia
                 if (userid == "000000")
                     strUserID = clsAppSetting.ApplicationSetting.UserID;
                 aDB.OpenConnection();
-                if (!Common.FileFolderRight(FileID, RIGHT.UNDOCHECKOUT, userid))
+                if (!Common.FileFolderRight(FileID, RIGHT.UNDOCHECKOUT, strUserID))
                 {
                     string strOwnerID = aDB.cmdExecuteScalar("SELECT OWNERID FROM CONTAINER WHERE FILEID='" + (FileID ?? "").Replace("'", "''") + "'", false).ToString();
-                    if (strOwnerID != userid)
+                    if (strOwnerID != strUserID)
                         return Resources.messages.A49;
                 }
             }
             catch (Exception ex)
             {
                 Common.Error_Display(ex);
+                return Resources.messages.A49;
             }
             finally
             {
