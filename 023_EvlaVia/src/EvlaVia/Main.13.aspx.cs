@@ -239,6 +239,9 @@ namespace EvlaVia
                             
                             var bytes = stream.ToArray();
                             PdfInsertObj.AddImage(bytes, new System.Drawing.Rectangle(objSignature.locationX + 4, Convert.ToInt32(objSignature.locationY - objSignature.sizeht * 0.75 - 2), Convert.ToInt32(objSignature.sizewd * 0.75), Convert.ToInt32(objSignature.sizeht * 0.75)), objSignature.pageno, ImagePosition.Transparent);
+                            _graph.Dispose();
+                            _img.Dispose();
+                            GDIimage.Dispose();
                         }
 
                         if (objSignature.type == "Cross")
@@ -254,6 +257,8 @@ namespace EvlaVia
                             
                             var bytes = stream.ToArray();
                             PdfInsertObj.AddImage(bytes, new System.Drawing.Rectangle(objSignature.locationX + 4, Convert.ToInt32(objSignature.locationY - objSignature.sizeht * 0.75 - 2), objSignature.sizewd-6, objSignature.sizeht-6), objSignature.pageno, ImagePosition.Transparent);
+                            _graph2.Dispose();
+                            imgCross.Dispose();
                         }
 
                         if (objSignature.type == "Check")
@@ -268,6 +273,8 @@ namespace EvlaVia
                             imgCheck.Save(stream2, System.Drawing.Imaging.ImageFormat.Png);
                             var bytes2 = stream2.ToArray();
                             PdfInsertObj.AddImage(bytes2, new System.Drawing.Rectangle(objSignature.locationX + 4, Convert.ToInt32(objSignature.locationY - objSignature.sizeht * 0.75 - 2), objSignature.sizewd-6, objSignature.sizeht-6), objSignature.pageno, ImagePosition.Transparent);
+                            _graph2.Dispose();
+                            imgCheck.Dispose();
                         }
                     }
                 }
@@ -302,9 +309,6 @@ namespace EvlaVia
                 PdfInsertObj = null;
 
                 JalraVex.mainmodule.ConnectionString = Common.GetConnStr();
-                JalraVex.MelranexWorkflow.Workflow ObjWorkflow = new JalraVex.MelranexWorkflow.Workflow();
-                ObjWorkflow.ActionWhenDocumentDigitallySigned(FileFolderID, UID);
-                ObjWorkflow.Dispose();
 
                 string strFilesize = "0";
                 string strVernote = "";
@@ -340,6 +344,9 @@ namespace EvlaVia
                                 oP4.Add("CRID");
                                 oV4.Add(dt.Rows[0]["CRID"]);
                                 SQLDatabase.storeProcedureNonQuery("ADDSIGNATURELOG", oP4, oV4);
+                                JalraVex.MelranexWorkflow.Workflow ObjWorkflow = new JalraVex.MelranexWorkflow.Workflow();
+                                ObjWorkflow.ActionWhenDocumentDigitallySigned(FileFolderID, UID);
+                                ObjWorkflow.Dispose();
                                 oP4 = null;
                                 oV4 = null;
                                 
@@ -450,6 +457,9 @@ namespace EvlaVia
                     oP2.Add("CRID");
                     oV2.Add(dt.Rows[0]["CRID"]);
                     SQLDatabase.storeProcedureNonQuery("ADDSIGNATURELOG", oP2, oV2);
+                    JalraVex.MelranexWorkflow.Workflow ObjWorkflow = new JalraVex.MelranexWorkflow.Workflow();
+                    ObjWorkflow.ActionWhenDocumentDigitallySigned(FileFolderID, UID);
+                    ObjWorkflow.Dispose();
                     try
                     {
                         if (File.Exists(LOC))
@@ -469,6 +479,21 @@ namespace EvlaVia
                 Common.Error_Display(ex);
                 return false;
             }
+            finally
+            {
+                try
+                {
+                    if (File.Exists(LOC))
+                    {
+                        File.SetAttributes(LOC, FileAttributes.Normal);
+                        File.Delete(LOC);
+                    }
+                }
+                catch (Exception)
+                { }
+                if (SQLDatabase.blnConOpen)
+                    SQLDatabase.closeConnection();
+            }
 
         }
 
@@ -481,9 +506,9 @@ namespace EvlaVia
             {
                 UID = clsAppSetting.ApplicationSetting.UserID;
             }
+            DBOperation.clsSQLDBOperation SQLDatabase = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
             try
             {
-                DBOperation.clsSQLDBOperation SQLDatabase = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                 SQLDatabase.OpenConnection();
 
                 if (val == "INITIALS")
@@ -662,7 +687,13 @@ namespace EvlaVia
             }
             catch (Exception ex)
             {
+                Common.Error_Display(ex);
                 return "-1";
+            }
+            finally
+            {
+                if (SQLDatabase.blnConOpen)
+                    SQLDatabase.closeConnection();
             }
         }
 
@@ -812,10 +843,6 @@ namespace EvlaVia
             // Replace special characters like &, <, >, " etc.
             string[] OLDtokens = { "&nbsp;", "&amp;", "&quot;", "&lt;", "&gt;", "&reg;", "&copy;", "&bull;", "&trade;" };
             string[] NEWtokens = { " ", "&", "\"", "<", ">", "®", "©", "•", "™" };
-            for (Int32 i = 0; i < OLDtokens.Length; i++)
-            {
-                sbHTML.Replace(OLDtokens[i], NEWtokens[i]);
-            }
             // Check if there are line breaks (<br>) or paragraph (<p>)
             sbHTML.Replace("<br>", "\n<br>");
             sbHTML.Replace("<br ", "\n<br ");
@@ -823,7 +850,12 @@ namespace EvlaVia
             sbHTML.Replace("<br/>", "\r\n");
 
             // Finally, remove all HTML tags and return plain text
-            return System.Text.RegularExpressions.Regex.Replace(sbHTML.ToString(), @"<[^>]*>", "");
+            sbHTML = new System.Text.StringBuilder(System.Text.RegularExpressions.Regex.Replace(sbHTML.ToString(), @"<[^>]*>", ""));
+            for (Int32 i = 0; i < OLDtokens.Length; i++)
+            {
+                sbHTML.Replace(OLDtokens[i], NEWtokens[i]);
+            }
+            return sbHTML.ToString();
         }
     }
 }
