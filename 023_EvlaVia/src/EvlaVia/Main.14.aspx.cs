@@ -338,11 +338,12 @@ namespace EvlaVia
                             Byte[] byteArr = (Byte[])objDB.cmdExecuteScalar("SELECT ICON FROM ICONMASTER WHERE ICONID=" + iconId.ToString(CultureInfo.InvariantCulture), false);
                             // FileMode.Create makes a new file or truncates an existing one, so a
                             // partly written earlier file is replaced.
-                            FileStream fs = new FileStream(HttpContext.Current.Server.MapPath("images\\Folder\\" + dtLinks.Rows[i]["ICONID"].ToString() + ".png"), FileMode.Create);
-
-                            fs.Seek(0, SeekOrigin.Begin);
-                            fs.Write(byteArr, 0, byteArr.Length);
-                            fs.Close();
+                            using (FileStream fs = new FileStream(HttpContext.Current.Server.MapPath("images\\Folder\\" + dtLinks.Rows[i]["ICONID"].ToString() + ".png"), FileMode.Create))
+                            {
+                                fs.Seek(0, SeekOrigin.Begin);
+                                fs.Write(byteArr, 0, byteArr.Length);
+                                fs.Close();
+                            }
                             dr["ICON"] = dtLinks.Rows[i]["ICONID"].ToString() + ".png";
                         }
                         catch (Exception)
