@@ -205,7 +205,7 @@ namespace EvlaVia
                         btnProfile.Checked = false;
                     }
                     string javascriptSet = "";
-                    javascriptSet = string.Format("SetPanelSize({0},{1},{2});", docTreeSplitterWidth, docViewerWidth, profileWidth);
+                    javascriptSet = string.Format(System.Globalization.CultureInfo.InvariantCulture, "SetPanelSize({0},{1},{2});", docTreeSplitterWidth, docViewerWidth, profileWidth);
                     Session["TWOFAVERIFIED"] = GalbeRio.ModMain.EncryptString("FALSE♠" + clsAppSetting.ApplicationSetting.UserID, "<ENCRYPTION_KEY>");
                     if (TreeMain.FocusedNode.Key == "MW")
                     {
@@ -971,7 +971,7 @@ namespace EvlaVia
                     TreeListNode parentNode = null;
                     if (str[1] == "false")
                     {
-                        TreeListNode nod = TreeMain.FindNodeByKeyValue(strArrBoth[0]);
+                        TreeListNode nod = TreeMain.FindNodeByKeyValue(strArrArchive[0]);
                         if (nod != null)
                         {
                             parentNode = nod.ParentNode;
@@ -1117,13 +1117,15 @@ namespace EvlaVia
                                         Session["FlagID"] = null;
                                         Session["FileID"] = strval;
                                         ScriptManager.RegisterClientScriptBlock(this, GetType(), "alert", "javascript:OpenVersionNotes()", true);
+                                        objFlag.Dispose();
                                         continue;
                                     }
 
                                     objFlag.Assign_Clear_Flag(FlagOperation.Clear, strval, clsAppSetting.ApplicationSetting.UserID);
-                                    if (strval.ToString().Substring(0, 2) == "FL" && strval.ToString() != "")
+                                    drgrid = ((DataTable)Session["GridData"]).Select("[" + ((DataTable)Session["GridData"]).Columns["ID"].ToString() + "] = '" + strval + "'");
+                                    if (strval.ToString().Substring(0, 2) == "FL" && drgrid.Length != 0 && drgrid[0]["LINKTO"].ToString() != "")
                                     {
-                                        objFlag.Assign_Clear_Flag(FlagOperation.Clear, strval, clsAppSetting.ApplicationSetting.UserID);
+                                        objFlag.Assign_Clear_Flag(FlagOperation.Clear, drgrid[0]["LINKTO"].ToString(), clsAppSetting.ApplicationSetting.UserID);
                                     }
                                     objFlag.Dispose();
                                     drgrid = ((DataTable)Session["GridData"]).Select("[" + ((DataTable)Session["GridData"]).Columns["ID"].ToString() + "] = '" + strval + "'");
@@ -1187,6 +1189,7 @@ namespace EvlaVia
                                     Session["FlagID"] = str[0];
                                     Session["FileID"] = strval;
                                     ScriptManager.RegisterClientScriptBlock(this, GetType(), "alert", "javascript:OpenVersionNotes()", true);
+                                    objFlag.Dispose();
                                     continue;
                                 }
                                 objFlag.Assign_Clear_Flag(FlagOperation.Assign, strval, clsAppSetting.ApplicationSetting.UserID, strUserName, Convert.ToInt32(str[0]));
@@ -1196,6 +1199,13 @@ namespace EvlaVia
 
                                 }
                             }
+                            else
+                            {
+                                objFlag.Dispose();
+                                blnProhibited = false;
+                                continue;
+                            }
+                            objFlag.Dispose();
 
                             if (hdnAppMode.Value.ToString() == "Explorer")
                             {
