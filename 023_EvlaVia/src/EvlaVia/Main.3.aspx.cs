@@ -458,7 +458,7 @@ namespace EvlaVia
                                                SqlText(clsAppSetting.ApplicationSetting.UserID) + "'";
                 }
 
-                Int16 filFolRBCount = Convert.ToInt16(objdb.cmdExecuteScalar(strSql, false));
+                Int32 filFolRBCount = Convert.ToInt32(objdb.cmdExecuteScalar(strSql, false));
 
                 if (filFolRBCount > 0)
                 {
@@ -475,7 +475,7 @@ namespace EvlaVia
                         strSql = "SELECT COUNT(*) FROM CONTAINER WHERE FILEDELETEFLAG='Y' AND SELFDELETEFLAG='Y' AND DELETEBY='" +
                                                    SqlText(clsAppSetting.ApplicationSetting.UserID) + "'";
                     }
-                    Int16 filConRBCount = Convert.ToInt16(objdb.cmdExecuteScalar(strSql, false));
+                    Int32 filConRBCount = Convert.ToInt32(objdb.cmdExecuteScalar(strSql, false));
                     if (filConRBCount > 0)
                     {
                         blnRBStatus = true;
@@ -689,9 +689,9 @@ namespace EvlaVia
         [WebMethod]
         public static string IsOwner(string FileID, string UID)
         {
+            clsSQLDBOperation objDB = new clsSQLDBOperation(Common.GetConnStr());
             try
             {
-                clsSQLDBOperation objDB = new clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
                 string OwnerID = ((object)objDB.cmdExecuteScalar("SELECT OWNERID FROM CONTAINER WHERE FILEID='" + SqlText(FileID.Substring(0, 10)) + "'", false)).ToString();
                 if (OwnerID == UID) return "T";
@@ -703,14 +703,19 @@ namespace EvlaVia
                 Common.Error_Display(ex);
                 return "F";
             }
+            finally
+            {
+                if (objDB.blnConOpen)
+                    objDB.closeConnection();
+            }
         }
 
         [WebMethod]
         public static string CheckRightsUndo(string FileID)
         {
+            clsSQLDBOperation objDB = new clsSQLDBOperation(Common.GetConnStr());
             try
             {
-                clsSQLDBOperation objDB = new clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
                 if (Common.FileFolderRight(FileID, RIGHT.UNDOCHECKOUT, null) == false)
                 {
@@ -727,6 +732,11 @@ namespace EvlaVia
             {
                 Common.Error_Display(ex);
                 return "";
+            }
+            finally
+            {
+                if (objDB.blnConOpen)
+                    objDB.closeConnection();
             }
         }
 
@@ -779,7 +789,7 @@ namespace EvlaVia
 
                 try
                 {
-                    if (HttpContext.Current.Request.Cookies["Melranex"]["DocsUser"] == null)
+                    if (HttpContext.Current.Request.Cookies["Melranex"] == null || HttpContext.Current.Request.Cookies["Melranex"]["DocsUser"] == null)
                     {
                         HttpCookie CKCookie = new HttpCookie("Melranex");
                         CKCookie.Expires = DateTime.Now.AddDays(-1);
