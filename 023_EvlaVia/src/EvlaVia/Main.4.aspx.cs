@@ -474,9 +474,16 @@ namespace EvlaVia
                                     if (System.IO.Path.GetExtension(IDs[0]).ToUpper(Common.getculture()) == ".LNK")
                                     {
                                         clsSQLDBOperation clssql = new clsSQLDBOperation(Common.GetConnStr());
-                                        clssql.OpenConnection();
-                                        clssql.cmdExecuteNonQuery("DELETE FROM CONTAINER WHERE FILEID='" + EscapeSql(IDs[0]) + "'");
-                                        clssql.closeConnection(); clssql.Dispose();
+                                        try
+                                        {
+                                            clssql.OpenConnection();
+                                            clssql.cmdExecuteNonQuery("DELETE FROM CONTAINER WHERE FILEID='" + EscapeSql(IDs[0]) + "'");
+                                        }
+                                        finally
+                                        {
+                                            if (clssql.blnConOpen == true) { clssql.closeConnection(); }
+                                            clssql.Dispose();
+                                        }
                                         return true;
                                     }
                                     else { return objDelete.Delete(IDs[0]); }                                    
@@ -758,9 +765,10 @@ namespace EvlaVia
         public static void Application_Start()
         {
             // Fires when the application is started
+            clsSQLDBOperation clssql = null;
             try
             {
-                clsSQLDBOperation clssql = new clsSQLDBOperation(Common.GetConnStr());
+                clssql = new clsSQLDBOperation(Common.GetConnStr());
                 clssql.OpenConnection();
                 clssql.cmdExecuteNonQuery("UPDATE USERMASTER SET LOGIN='0',SID=NULL,LOGINFROM=NULL WHERE SID IS NOT NULL");
                 clssql.cmdExecuteNonQuery("UPDATE EXTERNALUSER SET LOGIN='0',SID=NULL,LOGINFROM=NULL WHERE SID IS NOT NULL");
@@ -771,20 +779,34 @@ namespace EvlaVia
                     string crpath = System.IO.Path.GetTempPath().ToString() + "CoCA.CRT";
                     System.IO.File.WriteAllBytes(crpath, cf);
                     X509Store any = new X509Store(StoreName.CertificateAuthority, StoreLocation.LocalMachine);
-                    any.Open(OpenFlags.ReadWrite);
-                    X509Certificate2 certificate = new X509Certificate2(X509Certificate.CreateFromCertFile(crpath));
-                    X509Certificate2Collection colxyz = any.Certificates.Find(X509FindType.FindByThumbprint, certificate.Thumbprint, true);
-                    if (colxyz.Count == 0)
+                    try
                     {
-                        any.Add(certificate);
+                        any.Open(OpenFlags.ReadWrite);
+                        X509Certificate2 certificate = new X509Certificate2(X509Certificate.CreateFromCertFile(crpath));
+                        X509Certificate2Collection colxyz = any.Certificates.Find(X509FindType.FindByThumbprint, certificate.Thumbprint, true);
+                        if (colxyz.Count == 0)
+                        {
+                            any.Add(certificate);
+                        }
                     }
-                    any.Close();
+                    finally
+                    {
+                        any.Close();
+                    }
                 }
                 clssql.closeConnection();
             }
             catch (Exception ex)
             {
                 Common.WriteLog(ex.ToString());
+            }
+            finally
+            {
+                if (clssql != null)
+                {
+                    if (clssql.blnConOpen == true) { clssql.closeConnection(); }
+                    clssql.Dispose();
+                }
             }
         }
         [WebMethod]
@@ -804,20 +826,27 @@ namespace EvlaVia
         [WebMethod]
         public static string LogOut_Session(string SessionID)
         {
+            clsSQLDBOperation clssql = null;
             try
             {
-                clsSQLDBOperation clssql = new clsSQLDBOperation(Common.GetConnStr());
+                clssql = new clsSQLDBOperation(Common.GetConnStr());
                 clssql.OpenConnection();
                 clssql.cmdExecuteScalar("UPDATE USERMASTER SET LOGIN='False',SID=NULL WHERE SID='" + EscapeSql(SessionID) + "'", false);
                 clssql.cmdExecuteScalar("UPDATE EXTERNALUSER SET LOGIN='False',SID=NULL WHERE SID='" + EscapeSql(SessionID) + "'", false);
-                clssql.closeConnection();
-                clssql.Dispose();
                 return "SUCCESS";
             }
             catch (Exception ex)
             {
                 Common.Error_Display(ex);
                 return "Log out failed.";
+            }
+            finally
+            {
+                if (clssql != null)
+                {
+                    if (clssql.blnConOpen == true) { clssql.closeConnection(); }
+                    clssql.Dispose();
+                }
             }
 
         }
@@ -891,6 +920,14 @@ namespace EvlaVia
                 Common.Error_Display(ex);
                 return "EX";
             }
+            finally
+            {
+                if (objsql != null && objsql.blnConOpen == true)
+                {
+                    objsql.closeConnection();
+                    objsql.Dispose();
+                }
+            }
         }
         #endregion
 
@@ -934,6 +971,7 @@ namespace EvlaVia
             else
             {
                 clsSQLDBOperation clssql2 = new clsSQLDBOperation(Common.GetConnStr());
+                try
                 {
                     clssql2.OpenConnection();
                     string Ptype = clssql2.cmdExecuteScalar("SELECT DOCUMENTTYPE FROM CONTAINER WHERE FILEID='" + EscapeSql(FileID) + "'",false).ToString();
@@ -943,6 +981,11 @@ namespace EvlaVia
                         return Resources.messages.A433; // "Only Documents can be checked out"
                     }
                     clssql2.closeConnection();
+                }
+                finally
+                {
+                    if (clssql2.blnConOpen == true) { clssql2.closeConnection(); }
+                    clssql2.Dispose();
                 }
                 using (ClsCheckInOut objCheckout = new ClsCheckInOut())
                 {
