@@ -120,13 +120,14 @@ namespace EvlaVia
         public static string CanDelegateWFTask(string InstanceID, string TreeTag)
         {
             string _Result = "T";
+            clsSQLDBOperation o_clsSQLDBOperation = null;
             try
             {
-                clsSQLDBOperation o_clsSQLDBOperation = new clsSQLDBOperation(Common.GetConnStr());
+                o_clsSQLDBOperation = new clsSQLDBOperation(Common.GetConnStr());
                 o_clsSQLDBOperation.OpenConnection();
                 bool bLock;
                 object o;
-                o = o_clsSQLDBOperation.cmdExecuteScalar("SELECT INSTANCELOCK FROM WFINSTANCEMASTER WHERE INSTANCEID=" + Convert.ToInt16(InstanceID).ToString(), false);
+                o = o_clsSQLDBOperation.cmdExecuteScalar("SELECT INSTANCELOCK FROM WFINSTANCEMASTER WHERE INSTANCEID=" + Convert.ToInt32(InstanceID).ToString(), false);
                 if (o == (object)"-1")
                 {
                     bLock = false;
@@ -138,7 +139,7 @@ namespace EvlaVia
                 if (bLock)
                 {
                     string strOpUserName;
-                    strOpUserName = o_clsSQLDBOperation.cmdExecuteScalar("SELECT USERNAME FROM USERMASTER WHERE USERID=(SELECT INSTANCELOCKBY FROM WFINSTANCEMASTER WHERE INSTANCEID=" + Convert.ToInt16(InstanceID).ToString() + ")", false).ToString();
+                    strOpUserName = o_clsSQLDBOperation.cmdExecuteScalar("SELECT USERNAME FROM USERMASTER WHERE USERID=(SELECT INSTANCELOCKBY FROM WFINSTANCEMASTER WHERE INSTANCEID=" + Convert.ToInt32(InstanceID).ToString() + ")", false).ToString();
                     if (strOpUserName == "-1") { strOpUserName = ""; }
                     if ((strOpUserName == clsAppSetting.ApplicationSetting.UserName) || clsAppSetting.ApplicationSetting.IsAdmin)
                     {
@@ -147,7 +148,7 @@ namespace EvlaVia
                 }
                 else
                 {
-                    string nCurrentStep = new WFInstance(Convert.ToInt16(InstanceID)).CurrentStep;
+                    string nCurrentStep = new WFInstance(Convert.ToInt32(InstanceID)).CurrentStep;
                     WFSteps o_WFSteps = new WFSteps(nCurrentStep);
                     if (o_WFSteps.PREVENTDELEGATE)
                     {
@@ -161,7 +162,7 @@ namespace EvlaVia
 
                 bool bAdmin;
 
-                if (clsAppSetting.ApplicationSetting.IsAdmin || Convert.ToInt32(o_clsSQLDBOperation.cmdExecuteScalar("SELECT COUNT(WFIM.INSTANCEID) FROM WFINSTANCEMASTER WFIM WHERE WFIM.COMPLETED=0 AND WFIM.INSTANCEID=" + Convert.ToInt16(InstanceID).ToString() + " AND DBO.WF_GETUSERIDS( WFIM.MANAGERS,NULL,NULL ) LIKE '%" + clsAppSetting.ApplicationSetting.UserID + "%'", false)) > 0)
+                if (clsAppSetting.ApplicationSetting.IsAdmin || Convert.ToInt32(o_clsSQLDBOperation.cmdExecuteScalar("SELECT COUNT(WFIM.INSTANCEID) FROM WFINSTANCEMASTER WFIM WHERE WFIM.COMPLETED=0 AND WFIM.INSTANCEID=" + Convert.ToInt32(InstanceID).ToString() + " AND DBO.WF_GETUSERIDS( WFIM.MANAGERS,NULL,NULL ) LIKE '%" + clsAppSetting.ApplicationSetting.UserID + "%'", false)) > 0)
                 {
                     bAdmin = true;
                 }
@@ -179,6 +180,14 @@ namespace EvlaVia
             {
                 Common.Error_Display(ex);
                 return _Result;
+            }
+            finally
+            {
+                if (o_clsSQLDBOperation != null)
+                {
+                    o_clsSQLDBOperation.closeConnection();
+                    o_clsSQLDBOperation.Dispose();
+                }
             }
         }
 
@@ -569,6 +578,8 @@ namespace EvlaVia
                 if ((NewTasksIn + NewTaskInNotes + NewTaskOutNotes + NewAlertCount + NewWFTasks + NewWFOverDue + NewWFOthers + NewEForms) > 0)
                 {
                     string selectCmd = string.Format("SELECT * FROM EVENTNOTIFICATION WHERE EVENTSTATUS='N' AND USERID='{0}'", clsAppSetting.ApplicationSetting.UserID);
+                    o_SQLDBOprator.closeConnection();
+                    o_SQLDBOprator.Dispose();
                     o_SQLDBOprator = new clsSQLDBOperation(Common.GetConnStr());
                     dtResults = o_SQLDBOprator.cmdDataTable(selectCmd);
                     retVal = dtResults.Rows.Count == 0 ? null : new string[dtResults.Rows.Count];
@@ -615,9 +626,10 @@ namespace EvlaVia
 
         private static void GetPersonalTask()
         {
+            clsSQLDBOperation o_SQLDBOprator = null;
             try
             {
-                clsSQLDBOperation o_SQLDBOprator = new clsSQLDBOperation(Common.GetConnStr());
+                o_SQLDBOprator = new clsSQLDBOperation(Common.GetConnStr());
                 o_SQLDBOprator.OpenConnection();
                 DataTable dtbl;
                 ArrayList alParameterValue = new ArrayList();
@@ -634,7 +646,11 @@ namespace EvlaVia
             }
             catch (Exception)
             {
-
+                if (o_SQLDBOprator != null)
+                {
+                    o_SQLDBOprator.closeConnection();
+                    o_SQLDBOprator.Dispose();
+                }
             }
         }
 
