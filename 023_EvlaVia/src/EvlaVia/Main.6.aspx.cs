@@ -535,6 +535,14 @@ namespace EvlaVia
             {
                 Common.Error_Display(ex);
             }
+            finally
+            {
+                if (objDB != null)
+                {
+                    objDB.closeConnection();
+                    objDB.Dispose();
+                }
+            }
         }
 
         public void ClearFlag(string FFID)
@@ -591,6 +599,7 @@ namespace EvlaVia
         {
             ArrayList parameter = new ArrayList();
             ArrayList paramvalue = new ArrayList();
+            clsSQLDBOperation objDB = null;
 
             try
             {
@@ -598,22 +607,30 @@ namespace EvlaVia
                 parameter.Add("INTID"); paramvalue.Add(0);
                 parameter.Add("FFID"); paramvalue.Add(FFID);
                 parameter.Add("UID"); paramvalue.Add(clsAppSetting.ApplicationSetting.UserID);
-                clsSQLDBOperation objDB = new clsSQLDBOperation(Common.GetConnStr());
+                objDB = new clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
                 objDB.storeProcedureNonQuery("UPDATEFAVORITE", parameter, paramvalue);
                 parameter.Clear();
                 paramvalue.Clear();
-                objDB.Dispose();
             }
             catch (Exception ex)
             {
                 Common.Error_Display(ex);
+            }
+            finally
+            {
+                if (objDB != null)
+                {
+                    objDB.closeConnection();
+                    objDB.Dispose();
+                }
             }
         }
         private void RemoveFromFavorites(string FFID)
         {
             ArrayList parameter = new ArrayList();
             ArrayList paramvalue = new ArrayList();
+            clsSQLDBOperation objDB = null;
 
             try
             {
@@ -621,16 +638,23 @@ namespace EvlaVia
                 parameter.Add("INTID"); paramvalue.Add(1);
                 parameter.Add("FFID"); paramvalue.Add(FFID);
                 parameter.Add("UID"); paramvalue.Add(clsAppSetting.ApplicationSetting.UserID);
-                clsSQLDBOperation objDB = new clsSQLDBOperation(Common.GetConnStr());
+                objDB = new clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
                 objDB.storeProcedureNonQuery("UPDATEFAVORITE", parameter, paramvalue);
                 parameter.Clear();
                 paramvalue.Clear();
-                objDB.Dispose();
             }
             catch (Exception ex)
             {
                 Common.Error_Display(ex);
+            }
+            finally
+            {
+                if (objDB != null)
+                {
+                    objDB.closeConnection();
+                    objDB.Dispose();
+                }
             }
         }
 
