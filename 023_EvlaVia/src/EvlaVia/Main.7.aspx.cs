@@ -171,6 +171,7 @@ namespace EvlaVia
                    {
                        if (dtUser.Rows[0]["PARTICIPATEDBY"].ToString() == "")
                        {
+                           objDB.closeConnection();
                            e.Result = "SENDEMAILREMINDER" + Resources.messages.W104;
                            return;
                        }
@@ -191,6 +192,10 @@ namespace EvlaVia
                             e.Result = "SENDEMAILREMINDER" + string.Format(Resources.messages.W103, dtUser.Rows[0]["PARTICIPANTS"].ToString());
                        }
                     }
+                   else
+                   {
+                       objDB.closeConnection();
+                   }
                }
             }
             catch (Exception ex)
@@ -234,6 +239,12 @@ namespace EvlaVia
                             {
                                 byte[] Buffer = (byte[])dt.Rows[0]["DOCUMENT"];
                                 string strStoredName = Path.GetFileName(dt.Rows[0]["FILENAME"].ToString());
+                                string strBaseName = strStoredName;
+                                int intCopy = 1;
+                                while (fileNames.Any(n => string.Equals(n.ToString(), strStoredName, StringComparison.OrdinalIgnoreCase)))
+                                {
+                                    strStoredName = Path.GetFileNameWithoutExtension(strBaseName) + "(" + intCopy++ + ")" + Path.GetExtension(strBaseName);
+                                }
                                 FilePath = (Server.MapPath("Temp/" + SubDir + strStoredName));
                                 fileNames.Add(strStoredName);
                                 using (FileStream fs = new FileStream(FilePath, FileMode.Create))
