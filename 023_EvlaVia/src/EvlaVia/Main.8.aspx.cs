@@ -344,9 +344,9 @@ namespace EvlaVia
                     // years later, so these rows always come first whatever the direction. For
                     // example, with ascending order a date of 2020 becomes 1020 and sorts ahead of
                     // every unshifted date.
-                    if (GrdMain.GetRowValues(e.ListSourceRowIndex1, "ID") != null)
+                    if (e.GetRow1Value("ID") != null)
                     {
-                        if ((GrdMain.GetRowValues(e.ListSourceRowIndex1, "ID")).ToString().StartsWith("FD"))
+                        if ((e.GetRow1Value("ID")).ToString().StartsWith("FD"))
                         {
                             value1 = value1.AddYears(a);
                         }
@@ -356,9 +356,9 @@ namespace EvlaVia
                         value1 = value1.AddYears(a);
                     }
 
-                    if (GrdMain.GetRowValues(e.ListSourceRowIndex2, "ID") != null)
+                    if (e.GetRow2Value("ID") != null)
                     {
-                        if ((GrdMain.GetRowValues(e.ListSourceRowIndex2, "ID")).ToString().StartsWith("FD"))
+                        if ((e.GetRow2Value("ID")).ToString().StartsWith("FD"))
                         {
                             value2 = value2.AddYears(a);
                         }
@@ -422,9 +422,9 @@ namespace EvlaVia
                         value2 = e.Value2.ToString();
                     }
 
-                    if (GrdMain.GetRowValues(e.ListSourceRowIndex1, "ID") != null)
+                    if (e.GetRow1Value("ID") != null)
                     {
-                        if ((GrdMain.GetRowValues(e.ListSourceRowIndex1, "ID")).ToString().StartsWith("FD"))
+                        if ((e.GetRow1Value("ID")).ToString().StartsWith("FD"))
                         {
                             value1 = strValue2 + value1;
                         }
@@ -438,9 +438,9 @@ namespace EvlaVia
                         value1 = strValue2 + value1;
                     }
 
-                    if (GrdMain.GetRowValues(e.ListSourceRowIndex2, "ID") != null)
+                    if (e.GetRow2Value("ID") != null)
                     {
-                        if ((GrdMain.GetRowValues(e.ListSourceRowIndex2, "ID")).ToString().StartsWith("FD"))
+                        if ((e.GetRow2Value("ID")).ToString().StartsWith("FD"))
                         {
                             value2 = strValue2 + value2;
                         }
@@ -699,9 +699,8 @@ namespace EvlaVia
         {
             try
             {
-                // The using disposes the detail grid passed in as sender after its template is
-                // set.
-                using (ASPxGridView TempGridView = (ASPxGridView)sender)
+                // The detail grid passed in as sender gets its template set here.
+                ASPxGridView TempGridView = (ASPxGridView)sender;
                 {
                     using (clsWorkflow clsW = new clsWorkflow())
                     {
