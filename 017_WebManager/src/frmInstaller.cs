@@ -326,8 +326,8 @@ namespace WebManager
                     // which writes it as SiteName and possibly as WEBHOST. The pool must exist
                     // before the site points its default pool name at it.
                     ReadWriteWebconfig();
-                    mgr = new ServerManager();
                     addApplicationPool();
+                    mgr = new ServerManager();
                     string siteip;
                     if (this.txtSiteName.Text.Trim().ToUpper().Contains("LOCALHOST") || this.txtSiteName.Text.Contains("127.0.0.1") || this.txtSiteName.Text.ToString().Trim() == System.Environment.MachineName.ToString()) 
                     { 
