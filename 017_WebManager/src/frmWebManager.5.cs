@@ -131,9 +131,8 @@ namespace WebManager
                         break;
                 }
 
-                // The old file is deleted first because FileMode.OpenOrCreate does not truncate.
-                // Writing a shorter PNG over a longer one would otherwise leave the old file's
-                // trailing bytes in place.
+                // The old file is deleted first. The write below uses FileMode.Create, so even when
+                // the delete fails a shorter PNG does not keep the old file's trailing bytes.
                 if (File.Exists(Program.appPath + localfile))
                 {
                     try
@@ -149,7 +148,7 @@ namespace WebManager
                 {
                     // Failures here are only logged, so the preview reload below still runs
                     // against whatever file is on disk.
-                    FileStream fs = new FileStream((Program.appPath + localfile), FileMode.OpenOrCreate, FileAccess.ReadWrite);
+                    FileStream fs = new FileStream((Program.appPath + localfile), FileMode.Create, FileAccess.ReadWrite);
                     byte[] bytes = ms.ToArray();
 
                     fs.Write(bytes, 0, (int)bytes.Length);
@@ -204,8 +203,8 @@ namespace WebManager
 
                     peLoginLogo.Image = null;
 
-                    // This is deleted before writing for the same reason as in setShareImage:
-                    // OpenOrCreate keeps any existing length.
+                    // This is deleted before writing as in setShareImage; FileMode.Create below
+                    // truncates the file if the delete fails.
                     if (File.Exists(Program.appPath + "\\images\\loginform-background.png"))
                     {
                         try
@@ -219,7 +218,7 @@ namespace WebManager
                     }
                     try
                     {
-                        FileStream fs = new FileStream((Program.appPath + "\\images\\loginform-background.png"), FileMode.OpenOrCreate, FileAccess.ReadWrite);
+                        FileStream fs = new FileStream((Program.appPath + "\\images\\loginform-background.png"), FileMode.Create, FileAccess.ReadWrite);
                         byte[] bytes = ms.ToArray();
 
                         fs.Write(bytes, 0, (int)bytes.Length);
