@@ -106,7 +106,7 @@ namespace RESTMelranex
                                             bool ch = objCheckin.CheckOut(fileid, FileGUID, false, UserID, true, true);
                                             if (ch == true)
                                             {
-                                                string filepath = System.Web.HttpContext.Current.Server.MapPath(System.Web.HttpContext.Current.Request.ApplicationPath + "Upload") + @"\" + FileGUID;
+                                                string filepath = System.Web.HttpContext.Current.Server.MapPath(System.Web.HttpContext.Current.Request.ApplicationPath + "/Upload") + @"\" + FileGUID;
                                                 PDFSign Pdf = new PDFSign();
                                                 Pdf.LoadPDFDocument(File.ReadAllBytes(filepath));
                                                 Pdf.DigitalSignatureCertificate = Pdf.LoadCertificate((byte[])dtCert.Rows[0]["PFXFILE"], Common.strEndUsrCertpwd);
