@@ -225,7 +225,7 @@ Partial Public Module MainModule
                 dsrecFL.Clear()
             Else
                 'Get BLOB data based on read count for each 
-                For il_counter = 1 To fileSize - 1 Step STREAMARRAYMAXSIZE
+                For il_counter = 1 To fileSize Step STREAMARRAYMAXSIZE
 
                     ' Offsets are 1-based and advance by 1048576 bytes. For example, fileSize
                     ' 104857610 gives 100 full chunks covering bytes 1 to 104857600. Then
