@@ -2078,7 +2078,7 @@ Protected Overrides Sub OnStart(ByVal args() As String)
                 ' full chunk is read while start + 1048576 <= streamlength; otherwise the last
                 ' chunk is streamlength - start + 1 bytes long and closes the stream. For exactly
                 ' 105 MiB that gives 104 full chunks and a final chunk of 1048576 bytes.
-                For start As Long = 1 To streamlength - 1 Step MAXBUFFERSIZE
+                For start As Long = 1 To streamlength Step MAXBUFFERSIZE
 
                     If start + MAXBUFFERSIZE <= streamlength Then
                         arrParams.Add("INIT")
