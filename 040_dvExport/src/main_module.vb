@@ -393,7 +393,7 @@ Module main_module
                 BufferedFiledata.Clear()
             Else
                 'file size more than 100 MB
-                For i As Long = 1 To filesize - 1 Step BUFFERSIZE
+                For i As Long = 1 To filesize Step BUFFERSIZE
                     ' Only a chunk that ends exactly at the last byte is read through the
                     ' last-chunk branch. The stream is closed only there.
                     If i + BUFFERSIZE <= filesize Then
