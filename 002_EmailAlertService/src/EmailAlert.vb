@@ -876,7 +876,7 @@ Public Class EmailAlert
             End If
             ' Chunked path for files over 100 MB. Offsets here start at 1 and step by PAGE_SIZE:
             ' 1, 1048577, 2097153, and so on.
-            For Offset As Long = 1 To fileSize - 1 Step PAGE_SIZE
+            For Offset As Long = 1 To fileSize Step PAGE_SIZE
                 If Not Offset + PAGE_SIZE > fileSize Then
                     columnName.Add("INIT")
                     columnDATA.Add(INIT.ToString)
