@@ -1280,7 +1280,7 @@ Public Class EmailJobConfig
                 ' at 1, 1048577, … 103809025, then a last chunk at 104857601 of 104857610 −
                 ' 104857601 + 1 = 10 bytes. The last chunk always takes the Else branch, which
                 ' closes the stream.
-                For i = 1 To lBlobLen - 1 Step CHUNK_SIZE
+                For i = 1 To lBlobLen Step CHUNK_SIZE
                     If ((i + CHUNK_SIZE) <= lBlobLen) Then
                         sqlFields.Add("INIT")
                         sqlValues.Add(INIT.ToString)
