@@ -35,7 +35,7 @@ namespace EvlaVia
 
         protected void UCheckInFile_FileUploadComplete(object sender, FileUploadCompleteEventArgs e)
         {
-            String strTempName = System.DateTime.Now.Millisecond + Path.GetFileName(e.UploadedFile.FileName);
+            String strTempName = Guid.NewGuid().ToString("N") + Path.GetFileName(e.UploadedFile.FileName);
             String strName = e.UploadedFile.FileName;
             try
             {
