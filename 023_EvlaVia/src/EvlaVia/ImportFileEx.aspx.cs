@@ -2933,7 +2933,9 @@ namespace EvlaVia
         {
             try
             {
-                string millisecond = string.Format("{0}{1}", DateTime.Now.Millisecond, e.UploadedFile.FileName);//get milisecond to append to the file name
+                string millisecond = Guid.NewGuid().ToString("N") + Path.GetFileName(e.UploadedFile.FileName);
+                if (Array.IndexOf(new[] { ".asax", ".ascx", ".ashx", ".asmx", ".asp", ".aspx", ".axd", ".config", ".cshtml", ".rem", ".soap", ".svc", ".vbhtml" }, Path.GetExtension(millisecond).ToLowerInvariant()) >= 0)
+                    millisecond += ".upload";
                 string fullPath = Server.MapPath("~/Upload/" + millisecond);//upload file path
                 e.UploadedFile.SaveAs(fullPath);//save the uploaded file to get file path.
 
