@@ -991,7 +991,7 @@ namespace EvlaVia
                             {
                                 string[] errArray = err.Message.Split('?');
                                 int arrindex = 0;
-                                for (; index < errArray.Length - 1; index++)
+                                for (; arrindex < errArray.Length - 1; arrindex++)
                                 {
                                     System.Data.DataRow drRow;
                                     drRow = dtFailedResult.NewRow();
@@ -999,7 +999,7 @@ namespace EvlaVia
                                     String[] strSplitPath = Common.GetAbsolutePath(strFileId, "N").Split('>');
                                     drRow["NAME"] = Path.GetFileName(strSplitPath[1]);
                                     drRow["PATH"] = strSplitPath[1];
-                                    drRow["DISCRIPTION"] = (errArray[index].Split('#'))[0];
+                                    drRow["DISCRIPTION"] = (errArray[arrindex].Split('#'))[0];
                                     dtFailedResult.Rows.Add(drRow);
                                 }
                             }
