@@ -427,8 +427,9 @@ namespace EvlaVia.eForms
                     return;
                 string strExportFileType, filename = "";
                 using (MemoryStream stream = new MemoryStream())
+                using (PrintingSystem ps = new PrintingSystem())
+                using (PrintableComponentLink link = new PrintableComponentLink(ps))
                     {
-                    PrintableComponentLink link = new PrintableComponentLink(new PrintingSystem());
                     link.Component = exporter;
                     link.Margins.Left = link.Margins.Right = 50;
                     link.Landscape = true;
