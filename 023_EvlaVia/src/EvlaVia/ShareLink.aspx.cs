@@ -520,6 +520,7 @@ namespace EvlaVia
 
         private void ZipAllFiles()
         {
+            ICSharpCode.SharpZipLib.Zip.ZipOutputStream strm = null;
             try
             {
                 string ZipfileName = string.Empty;
@@ -531,7 +532,7 @@ namespace EvlaVia
                 string strGuid = Guid.NewGuid().ToString() + "/";
                 Directory.CreateDirectory(Server.MapPath("Temp/" + strGuid));
                 string path = Server.MapPath("Temp/" + strGuid + ZipfileName + ".zip");
-                ICSharpCode.SharpZipLib.Zip.ZipOutputStream strm = new ICSharpCode.SharpZipLib.Zip.ZipOutputStream(File.Create(path));
+                strm = new ICSharpCode.SharpZipLib.Zip.ZipOutputStream(File.Create(path));
 
                 string filename = string.Empty;
                 int size = 0;
@@ -609,6 +610,11 @@ namespace EvlaVia
             }
             catch (Exception ex1)
             {
+                if (strm != null)
+                {
+                    try { strm.Close(); }
+                    catch (Exception) { }
+                }
                 Common.Error_Display(ex1);
             }
         }
