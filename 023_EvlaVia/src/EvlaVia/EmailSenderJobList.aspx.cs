@@ -65,7 +65,7 @@ namespace EvlaVia
                     }
                     else if (Request[postEventArgumentID].StartsWith("CheckAccess##"))
                     {
-                        int ID = Convert.ToInt16(Request[postEventArgumentID].Split(new string[] { "##" }, StringSplitOptions.None)[1].ToString());
+                        int ID = Convert.ToInt32(Request[postEventArgumentID].Split(new string[] { "##" }, StringSplitOptions.None)[1].ToString());
                         if (clsAppSetting.ApplicationSetting.getEmailReminderright == true || checkEmailReminderAccess(ID)==true)
                         {
                             ScriptManager.RegisterStartupScript(this, this.GetType(), "", "window.OpenEditForm();", true);
@@ -98,7 +98,7 @@ namespace EvlaVia
                         System.Collections.Generic.List<object> LstJobName = ASPxGVProfile.GetSelectedFieldValues("JOBNAME");
                         string jobId = LstJobID[0].ToString();
                         string jobName = LstJobName[0].ToString();
-                        if (clsAppSetting.ApplicationSetting.getEmailReminderright == false && checkEmailReminderAccess(Convert.ToInt16(jobId)) == false)
+                        if (clsAppSetting.ApplicationSetting.getEmailReminderright == false && checkEmailReminderAccess(Convert.ToInt32(jobId)) == false)
                         {
                             ScriptManager.RegisterStartupScript(this, this.GetType(), "", "window.ShowRestrictionMessage();", true);
                         }
