@@ -160,10 +160,9 @@ namespace EvlaVia
         [WebMethod()]
         public static string GetUserData(string val)
         {
-
+            clsSQLDBOperation objDB = new clsSQLDBOperation(Common.GetConnStr());
             try
             {
-                clsSQLDBOperation objDB = new clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
                 if(val== "INITIALS")
                 {
@@ -231,7 +230,10 @@ namespace EvlaVia
             {
                 return "-1";
             }
-
+            finally
+            {
+                objDB.closeConnection();
+            }
         }
 
 
