@@ -299,11 +299,12 @@ namespace EvlaVia
                     try
                     {
                         byte[] image = (byte[])objDB.cmdExecuteScalar("SELECT ICON FROM ICONMASTER WHERE ICONID=" + dr["ICONID"], false);
-                        FileStream oFileStream;
-                        oFileStream = new FileStream(HttpContext.Current.Server.MapPath("images\\Folder\\" + dr["ICONID"].ToString() + ".png"), FileMode.Create);
-                        oFileStream.Seek(0, SeekOrigin.Begin);
-                        oFileStream.Write(image, 0, image.Length);
-                        oFileStream.Close();
+                        using (FileStream oFileStream = new FileStream(HttpContext.Current.Server.MapPath("images\\Folder\\" + dr["ICONID"].ToString() + ".png"), FileMode.Create))
+                        {
+                            oFileStream.Seek(0, SeekOrigin.Begin);
+                            oFileStream.Write(image, 0, image.Length);
+                            oFileStream.Close();
+                        }
                         dr["ICON"] = "Images\\Folder\\" + dr["ICONID"].ToString() + ".png";
                     }
                     catch (Exception ex)
