@@ -113,10 +113,12 @@ namespace EvlaVia
                             try
                             {
                                 Byte[] ICON = (Byte[])objdb.cmdExecuteScalar("SELECT ICON FROM ICONMASTER WHERE ICONID=" + dtF.Rows[0]["ICONID"]?.ToString(), false);
-                                FileStream fswrite = new FileStream(Server.MapPath("images\\Folder\\" + dtF.Rows[0]["ICONID"].ToString() + ".png"), FileMode.Create);
-                                fswrite.Seek(0, System.IO.SeekOrigin.Begin);
-                                fswrite.Write(ICON, 0, ICON.Length);
-                                fswrite.Close();
+                                using (FileStream fswrite = new FileStream(Server.MapPath("images\\Folder\\" + dtF.Rows[0]["ICONID"].ToString() + ".png"), FileMode.Create))
+                                {
+                                    fswrite.Seek(0, System.IO.SeekOrigin.Begin);
+                                    fswrite.Write(ICON, 0, ICON.Length);
+                                    fswrite.Close();
+                                }
                                 imgIcon.ImageUrl = "images/folder/" + dtF.Rows[0]["ICONID"].ToString() + ".png";
                                 imgIcon.AlternateText = dtF.Rows[0]["ICONID"].ToString();
                             }
@@ -362,10 +364,12 @@ namespace EvlaVia
                                     try
                                     {
                                         Byte[] ICON = (Byte[])objdb.cmdExecuteScalar("SELECT ICON FROM ICONMASTER WHERE ICONID=" + dtF.Rows[0]["ACTUALICON"]?.ToString(), false);
-                                        FileStream fswrite = new FileStream(Server.MapPath("images\\Folder\\" + dtF.Rows[0]["ACTUALICON"].ToString() + ".png"), FileMode.Create);
-                                        fswrite.Seek(0, System.IO.SeekOrigin.Begin);
-                                        fswrite.Write(ICON, 0, ICON.Length);
-                                        fswrite.Close();
+                                        using (FileStream fswrite = new FileStream(Server.MapPath("images\\Folder\\" + dtF.Rows[0]["ACTUALICON"].ToString() + ".png"), FileMode.Create))
+                                        {
+                                            fswrite.Seek(0, System.IO.SeekOrigin.Begin);
+                                            fswrite.Write(ICON, 0, ICON.Length);
+                                            fswrite.Close();
+                                        }
                                         imgIcon.ImageUrl = "images/folder/" + dtF.Rows[0]["ACTUALICON"].ToString() + ".png";
                                         imgIcon.AlternateText = dtF.Rows[0]["ACTUALICON"].ToString();
 
