@@ -54,10 +54,12 @@ namespace EvlaVia
                                 try
                                 {
                                     byte[] _ICON = (byte[])objDB.cmdExecuteScalar("SELECT ICON FROM ICONMASTER WHERE ICONID=" + dtIcon.Rows[i]["ICONID"] ?.ToString(), false);
-                                    FileStream oFS = new FileStream(Server.MapPath("images\\Folder\\" + dtIcon.Rows[i]["ICONID"].ToString() + ".png"), FileMode.Create);
-                                    oFS.Seek(0, System.IO.SeekOrigin.Begin);
-                                    oFS.Write(_ICON, 0, _ICON.Length);
-                                    oFS.Close();
+                                    using (FileStream oFS = new FileStream(Server.MapPath("images\\Folder\\" + dtIcon.Rows[i]["ICONID"].ToString() + ".png"), FileMode.Create))
+                                    {
+                                        oFS.Seek(0, System.IO.SeekOrigin.Begin);
+                                        oFS.Write(_ICON, 0, _ICON.Length);
+                                        oFS.Close();
+                                    }
                                     dr["IMAGEURL"] = "images/folder/" + dtIcon.Rows[i]["ICONID"].ToString() + ".png";
                                 }
                                 catch (Exception E1)
@@ -77,10 +79,12 @@ namespace EvlaVia
                                 try
                                 {
                                     byte[] _ICON = (byte[])objDB.cmdExecuteScalar("SELECT ICON FROM ICONMASTER WHERE ICONID=" + dtIcon.Rows[i]["ICONID"] ?.ToString(), false);
-                                    FileStream oFS = new FileStream(Server.MapPath("images\\Folder\\" + dtIcon.Rows[i]["ICONID"].ToString() + ".png"), FileMode.Create);
-                                    oFS.Seek(0, System.IO.SeekOrigin.Begin);
-                                    oFS.Write(_ICON, 0, _ICON.Length);
-                                    oFS.Close();
+                                    using (FileStream oFS = new FileStream(Server.MapPath("images\\Folder\\" + dtIcon.Rows[i]["ICONID"].ToString() + ".png"), FileMode.Create))
+                                    {
+                                        oFS.Seek(0, System.IO.SeekOrigin.Begin);
+                                        oFS.Write(_ICON, 0, _ICON.Length);
+                                        oFS.Close();
+                                    }
                                     dr["IMAGEURL"] = "images/folder/" + dtIcon.Rows[i]["ICONID"].ToString() + ".png";
                                 }
                                 catch (Exception E1)
