@@ -251,10 +251,12 @@ namespace EvlaVia
                                     clsSQLDBOperation clsDB = new clsSQLDBOperation(Common.GetConnStr());
                                     clsDB.OpenConnection();
                                     byte[] blob = (byte[])clsDB.cmdExecuteScalar("SELECT ICON FROM ICONMASTER WHERE ICONID=" + ds.Tables[0].Rows[0]["ICONID"]?.ToString(), false);
-                                    FileStream fs = new FileStream(HttpContext.Current.Server.MapPath("images\\Folder\\" + ds.Tables[0].Rows[0]["ICONID"].ToString() + ".png"), FileMode.Create);
-                                    fs.Seek(0, SeekOrigin.Begin);
-                                    fs.Write(blob, 0, blob.Length);
-                                    fs.Close();
+                                    using (FileStream fs = new FileStream(HttpContext.Current.Server.MapPath("images\\Folder\\" + ds.Tables[0].Rows[0]["ICONID"].ToString() + ".png"), FileMode.Create))
+                                    {
+                                        fs.Seek(0, SeekOrigin.Begin);
+                                        fs.Write(blob, 0, blob.Length);
+                                        fs.Close();
+                                    }
                                     clsDB.closeConnection();
                                     imgFile.Src = string.Format("images/folder/{0}.png", ds.Tables[0].Rows[0]["ICONID"].ToString());
                                 }
