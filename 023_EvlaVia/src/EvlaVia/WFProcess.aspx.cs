@@ -1390,7 +1390,7 @@ namespace EvlaVia
 
                 WFUserActions objUserAction = new WFUserActions();
                 bool blnDone;
-                if (!objUserAction.IsActionTaken(Convert.ToInt16(hdnWFProcess["objCurInstanceDetails.ProcessID"]), Convert.ToInt16(hdnWFProcess["objWFInstance.InstanceID"])))
+                if (!objUserAction.IsActionTaken(Convert.ToInt16(hdnWFProcess["objCurInstanceDetails.ProcessID"]), Convert.ToInt32(hdnWFProcess["objWFInstance.InstanceID"])))
                 {
                     if (chkDelegate.Checked)
                     {
@@ -1469,7 +1469,7 @@ namespace EvlaVia
                                 r++;
                             }
                         }
-                        blnDone = objUserAction.SaveUserAction(WFAssignType.Byuser, Convert.ToInt16(hdnWFProcess["objWFInstance.InstanceID"]), WFCompletion_Cancel_Type.None, hdnWFProcess["objWFInstance.CurrentStep"].ToString(), PartiAttachment.GetItemList, NextStepParti.GetItemList);
+                        blnDone = objUserAction.SaveUserAction(WFAssignType.Byuser, Convert.ToInt32(hdnWFProcess["objWFInstance.InstanceID"]), WFCompletion_Cancel_Type.None, hdnWFProcess["objWFInstance.CurrentStep"].ToString(), PartiAttachment.GetItemList, NextStepParti.GetItemList);
                         ResetInstance(Convert.ToInt32(hdnWFProcess["objWFInstance.InstanceID"]));
                     }
                 }
@@ -1765,7 +1765,7 @@ namespace EvlaVia
                     objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                     objDB.OpenConnection();
                     object WFLock;
-                    WFLock = objDB.cmdExecuteScalar("SELECT INSTANCELOCK FROM WFINSTANCEMASTER WHERE INSTANCEID=" + Convert.ToInt16(hdnWFProcess["objWFInstance.InstanceID"]));
+                    WFLock = objDB.cmdExecuteScalar("SELECT INSTANCELOCK FROM WFINSTANCEMASTER WHERE INSTANCEID=" + Convert.ToInt32(hdnWFProcess["objWFInstance.InstanceID"]));
 
                     bool WfLocked;
                     if (WFLock == (object)"-1")
@@ -1782,7 +1782,7 @@ namespace EvlaVia
                     {
                         Common.ShowMessage(Resources.Resource.App_MessageTitle, Resources.messages.W25);
                         string InstLockBy;                       
-                            InstLockBy = (objDB.cmdExecuteScalar("SELECT USERNAME FROM USERMASTER WHERE USERID=(SELECT INSTANCELOCKBY FROM WFINSTANCEMASTER WHERE INSTANCEID=" + Convert.ToInt16(hdnWFProcess["objWFInstance.InstanceID"]) + ")")).ToString();
+                            InstLockBy = (objDB.cmdExecuteScalar("SELECT USERNAME FROM USERMASTER WHERE USERID=(SELECT INSTANCELOCKBY FROM WFINSTANCEMASTER WHERE INSTANCEID=" + Convert.ToInt32(hdnWFProcess["objWFInstance.InstanceID"]) + ")")).ToString();
                         if (InstLockBy == "-1")
                         {
                             InstLockBy = "";
@@ -1797,7 +1797,7 @@ namespace EvlaVia
 
                     else
                     {                        
-                        LockUnLockProcess(true, Convert.ToInt16(hdnWFProcess["objWFInstance.InstanceID"]));
+                        LockUnLockProcess(true, Convert.ToInt32(hdnWFProcess["objWFInstance.InstanceID"]));
                         ShowProcessToolTip(Resources.Resource.WFTakeOSmsg);
                         chkDelegate.Checked = false;
                         chkDelegate.ClientEnabled = false;
@@ -1805,7 +1805,7 @@ namespace EvlaVia
                 }
                 else
                 {
-                    LockUnLockProcess(false, Convert.ToInt16(hdnWFProcess["objWFInstance.InstanceID"]));
+                    LockUnLockProcess(false, Convert.ToInt32(hdnWFProcess["objWFInstance.InstanceID"]));
                     ShowProcessToolTip(Resources.Resource.WFTakeOSmsgSurrender);
                     chkDelegate.ClientEnabled = true;
 
