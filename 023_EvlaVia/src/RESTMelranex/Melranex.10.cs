@@ -395,12 +395,12 @@ namespace RESTMelranex
                         locked = Convert.ToBoolean(res);
                     if (locked == false || EvlaVia.Common.IsAdmin(UserID))
                     {
-                        LockUnLockProcess(true, Convert.ToInt16(InstanceID), UserID);
+                        LockUnLockProcess(true, Convert.ToInt32(InstanceID), UserID);
                     }
                 }
                 else
                 {
-                    LockUnLockProcess(false, Convert.ToInt16(InstanceID), UserID);
+                    LockUnLockProcess(false, Convert.ToInt32(InstanceID), UserID);
                 }
                 FileFolders objresult1 = new FileFolders();
                 arrResponse = new ArrayList();
