@@ -223,7 +223,7 @@ namespace EvlaVia
 
                     UPMainTabs.Update();
 
-                    string sJsCode1 = string.Format("SetPanelSize({0},{1});", rtPanelWidthpc, rtPanelWidth);
+                    string sJsCode1 = string.Format(System.Globalization.CultureInfo.InvariantCulture, "SetPanelSize({0},{1});", rtPanelWidthpc, rtPanelWidth);
                     this.Page.ClientScript.RegisterStartupScript(this.GetType(), "testFunction", sJsCode1, true);
 
                 }
