@@ -1307,8 +1307,15 @@ namespace EvlaVia
                         {
 
                             Byte[] Documents = (byte[])dt.Rows[0]["DOCUMENT"];
-                            strPath = Server.MapPath("Temp/" + cUserIDPath + dt.Rows[0]["FILENAME"]);
-                            lstFileNames.Add(dt.Rows[0]["FILENAME"]);
+                            string strStoredName = dt.Rows[0]["FILENAME"].ToString();
+                            string strBaseName = strStoredName;
+                            int intCopy = 1;
+                            while (lstFileNames.Any(n => string.Equals(n.ToString(), strStoredName, StringComparison.OrdinalIgnoreCase)))
+                            {
+                                strStoredName = Path.GetFileNameWithoutExtension(strBaseName) + "(" + intCopy++ + ")" + Path.GetExtension(strBaseName);
+                            }
+                            strPath = Server.MapPath("Temp/" + cUserIDPath + strStoredName);
+                            lstFileNames.Add(strStoredName);
                             FileStream strm;
                             strm = new FileStream(strPath, FileMode.Create);
                             strm.Seek(0, SeekOrigin.Begin);
