@@ -37,11 +37,11 @@ namespace EvlaVia
                     Common.ShowMessage(Resource.App_MessageTitle, messages.A49);
                     return;
                 }
-                short intFlag = 0;
-                intFlag = Convert.ToInt16(DB.cmdExecuteScalar("SELECT COUNT(*) FROM FOLDERSTRUCTURE WHERE FOLDERHEADER='" + DrID.Replace("'", "''") + "' AND FOLDERDELETEFLAG='Y'"));
+                int intFlag = 0;
+                intFlag = Convert.ToInt32(DB.cmdExecuteScalar("SELECT COUNT(*) FROM FOLDERSTRUCTURE WHERE FOLDERHEADER='" + DrID.Replace("'", "''") + "' AND FOLDERDELETEFLAG='Y'"));
                 if (intFlag == 0)
                 {
-                    intFlag = Convert.ToInt16(DB.cmdExecuteScalar("SELECT COUNT(*) FROM CONTAINER WHERE FOLDERID='" + DrID.Replace("'", "''") + "' AND FILEDELETEFLAG='Y'"));
+                    intFlag = Convert.ToInt32(DB.cmdExecuteScalar("SELECT COUNT(*) FROM CONTAINER WHERE FOLDERID='" + DrID.Replace("'", "''") + "' AND FILEDELETEFLAG='Y'"));
                 }
                 string strSQL = null;
                 if (intFlag > 0)
