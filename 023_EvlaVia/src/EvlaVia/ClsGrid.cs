@@ -288,7 +288,7 @@ namespace EvlaVia
                     // Rows the user owns skip the rights check. userRights caches each SEID that
                     // has already passed, so each security id is evaluated at most once per fill.
                     // A row whose LIST right fails is skipped entirely.
-                    if (clsAppSetting.ApplicationSetting.UserID != dsDocs.Tables[0].Rows[i]["OWNERID"] &&
+                    if (clsAppSetting.ApplicationSetting.UserID.ToString() != dsDocs.Tables[0].Rows[i]["OWNERID"].ToString() &&
                         !userRights.Contains(dsDocs.Tables[0].Rows[i]["SEID"]))
                     {
                         DataRow[] dtrow = null;
@@ -569,7 +569,7 @@ namespace EvlaVia
                     dSection.Dispose();
                     for (var i = 0; i <= ds.Tables[0].Rows.Count - 1; i++)
                     {
-                        if (clsAppSetting.ApplicationSetting.UserID != ds.Tables[0].Rows[i]["OWNERID"] &&
+                        if (clsAppSetting.ApplicationSetting.UserID.ToString() != ds.Tables[0].Rows[i]["OWNERID"].ToString() &&
                             !userRights.Contains(ds.Tables[0].Rows[i]["SEID"]))
                         {
                             DataRow[] dtrow = null;
@@ -1288,7 +1288,7 @@ namespace EvlaVia
                 dtSecurity = dsDocs.Tables["SECURITY"].Copy();
                 for (var i = 0; i <= dsDocs.Tables[0].Rows.Count - 1; i++)
                 {
-                    if (clsAppSetting.ApplicationSetting.UserID != dsDocs.Tables[0].Rows[i]["OWNERID"] &&
+                    if (clsAppSetting.ApplicationSetting.UserID.ToString() != dsDocs.Tables[0].Rows[i]["OWNERID"].ToString() &&
                         !userRights.Contains(dsDocs.Tables[0].Rows[i]["SEID"]))
                     {
                         DataRow[] dtrow = null;
@@ -1393,7 +1393,7 @@ namespace EvlaVia
                 dtSecurity = dsDocs.Tables["SECURITY"].Copy();
                 for (var i = 0; i <= dsDocs.Tables[0].Rows.Count - 1; i++)
                 {
-                    if (clsAppSetting.ApplicationSetting.UserID != dsDocs.Tables[0].Rows[i]["OWNERID"] &&
+                    if (clsAppSetting.ApplicationSetting.UserID.ToString() != dsDocs.Tables[0].Rows[i]["OWNERID"].ToString() &&
                         !userRights.Contains(dsDocs.Tables[0].Rows[i]["SEID"]))
                     {
                         DataRow[] dtrow = null;
@@ -2919,7 +2919,7 @@ namespace EvlaVia
                 var iDocSearchPath = new string[3];
                 for (var i = 0; i <= dsDocs.Tables[0].Rows.Count - 1; i++)
                 {
-                    if (clsAppSetting.ApplicationSetting.UserID != dsDocs.Tables[0].Rows[i]["OWNERID"] &&
+                    if (clsAppSetting.ApplicationSetting.UserID.ToString() != dsDocs.Tables[0].Rows[i]["OWNERID"].ToString() &&
                         !userRights.Contains(dsDocs.Tables[0].Rows[i]["SEID"]))
                     {
                         DataRow[] dtrow = null;
