@@ -67,7 +67,7 @@ namespace EvlaVia
              {
                  for (int i = iCount - 1; i >= 0; i--)
                  {
-                     if (clsAppSetting.ApplicationSetting.UserID != dsDocs.Tables[0].Rows[i]["OWNERID"] && arrSecurity.Contains(dsDocs.Tables[0].Rows[i]["SECURITYID"]) == false)
+                     if (clsAppSetting.ApplicationSetting.UserID.ToString() != dsDocs.Tables[0].Rows[i]["OWNERID"].ToString() && arrSecurity.Contains(dsDocs.Tables[0].Rows[i]["SECURITYID"]) == false)
                      {
                          DataRow[] drrole = null;
 
