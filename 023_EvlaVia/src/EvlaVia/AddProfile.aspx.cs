@@ -192,11 +192,11 @@ namespace EvlaVia
 
                                 for (int j = 0; j <= dt_exttable.Rows.Count - 1; j++)
                                 {
-                                    // A property is linked when its ID appears anywhere in
-                                    // PROPERTYIDS, because this is a substring match. The bit
+                                    // A property is linked when its ID is one of the
+                                    // comma-separated PROPERTYIDS. The bit
                                     // column's ToString is compared to "True". If several rows
                                     // match, the last one wins.
-                                    if (dt_exttable.Rows[j]["PROPERTYIDS"].ToString().Contains(dtAsgnProp.Rows[k]["PROPERTYID"].ToString()) && dt_exttable.Rows[j]["INDEXRELATION"].ToString() == "True")
+                                    if (dt_exttable.Rows[j]["PROPERTYIDS"].ToString().Split(',').Contains(dtAsgnProp.Rows[k]["PROPERTYID"].ToString()) && dt_exttable.Rows[j]["INDEXRELATION"].ToString() == "True")
                                     {
                                         dtAsgnProp.Rows[k]["EXTERNALID"] = dt_exttable.Rows[j]["ID"].ToString();
                                         dtAsgnProp.Rows[k]["DEPENDSON"] = dt_exttable.Rows[j]["DEPENDENTON"].ToString();
