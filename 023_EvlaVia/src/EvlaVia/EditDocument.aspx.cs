@@ -205,7 +205,7 @@ namespace EvlaVia
             {
                 //prepare dragfile
                 string strFileName = Path.GetFileName(hdnFILENAME.Value.ToString());
-                string strrnd = DateTime.Now.Millisecond.ToString() + strFileName;
+                string strrnd = Guid.NewGuid().ToString("N") + strFileName;
                 string strDest = Server.MapPath(string.Format("{0}/{1}", "Upload", strrnd));
                 string strUploadDir = Path.GetFullPath(Server.MapPath("Upload")).TrimEnd(Path.DirectorySeparatorChar) + Path.DirectorySeparatorChar;
                 if (!Path.GetFullPath(strDest).StartsWith(strUploadDir, StringComparison.OrdinalIgnoreCase))
