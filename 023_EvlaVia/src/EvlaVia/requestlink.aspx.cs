@@ -517,7 +517,9 @@ namespace EvlaVia
             {
                 string strFileNamePath;
 
-                string tempfile = System.DateTime.Now.Millisecond.ToString() + System.IO.Path.GetFileName(e.UploadedFile.FileName);
+                string tempfile = Guid.NewGuid().ToString("N") + System.IO.Path.GetFileName(e.UploadedFile.FileName);
+                if (Array.IndexOf(new[] { ".asax", ".ascx", ".ashx", ".asmx", ".asp", ".aspx", ".axd", ".config", ".cshtml", ".rem", ".soap", ".svc", ".vbhtml" }, System.IO.Path.GetExtension(tempfile).ToLowerInvariant()) >= 0)
+                    tempfile += ".upload";
 
                 strFileNamePath = Server.MapPath("~/Upload/" + tempfile);
 
