@@ -274,7 +274,7 @@ Partial Public Class frmOpenvault
                             ' PROPERTYIDS lists, comma-separated, the properties filled by
                             ' this row's QUERY.
                             Dim pids As String = CStr(rw("PROPERTYIDS"))
-                            If pids.Contains(pid) Then
+                            If pids.Split(","c).Contains(pid) Then
                                 pfound = True
                                 If vwSelectedView.GetRowCellValue(e.RowHandle, vwSelectedView.Columns("DATATYPE")).ToString.ToUpper(Cl_En) = "USERGROUP" Then
                                     ' A new item per open, so each cell's list binds to its
@@ -493,7 +493,7 @@ Partial Public Class frmOpenvault
                                     Exit For
                                 Else
                                     If rw("DEPENDENTON").ToString <> "" Then
-                                        If rw("PROPERTYIDS").ToString.Contains(pid) Then
+                                        If rw("PROPERTYIDS").ToString.Split(","c).Contains(pid) Then
                                             ' And binds tighter than Or here too: the group is
                                             ' requeried when pid has no table yet, or when pid
                                             ' is a USERGROUP property not yet listed in
