@@ -24,7 +24,7 @@ Partial Public Class ProfileProperty
 
                     If dtExt_prop.Rows.Count <> 0 Then
                         For Each item As DataRow In dtExt_prop.Rows
-                            If CStr(item("PROPERTYIDS")).Contains(currentID) Then
+                            If CStr(item("PROPERTYIDS")).Split(","c).Contains(currentID) Then
                             End If
                         Next
                     End If

@@ -434,14 +434,14 @@ Partial Public Class ProfileProperty
                     If gv.GetRowCellValue(e.RowHandle, gv.Columns("DATATYPE")).ToString().ToUpper(Cl_En) = "USERGROUP" Then
                         Dim proID As String = CStr(gv.GetRowCellValue(e.RowHandle, gv.Columns("PROPERTYID")))
                         Dim bolisLeadprop As Boolean
-                        ' A property counts as a lead property when its id appears as a substring
-                        ' of some row's PROPERTYIDS. Once it is set to True, later rows cannot
+                        ' A property counts as a lead property when its id is one of some row's
+                        ' comma-separated PROPERTYIDS. Once it is set to True, later rows cannot
                         ' clear it.
                         If dtExt_prop.Rows.Count = 0 Then
                             bolisLeadprop = False
                         Else
                             For Each drprop As DataRow In dtExt_prop.Rows
-                                If CStr(drprop("PROPERTYIDS")).Contains(proID) Then
+                                If CStr(drprop("PROPERTYIDS")).Split(","c).Contains(proID) Then
                                     bolisLeadprop = True
                                 End If
                             Next
@@ -828,7 +828,7 @@ Partial Public Class ProfileProperty
                                         Exit For
                                     End If
                                 ElseIf drprop("DEPENDENTON").ToString() <> "" Then
-                                    If drprop("PROPERTYIDS").ToString().Contains(PID) Then
+                                    If drprop("PROPERTYIDS").ToString().Split(","c).Contains(PID) Then
                                         If Not dslkp.Tables.Contains(PID) Or (gv.GetRowCellValue(e.RowHandle, gv.Columns("DATATYPE")).ToString().ToUpper(Cl_En) = "USERGROUP" And Not arrDepUserGrpFilled.Contains(PID)) Then
                                             ' DEPENDENTON is a comma-separated list of property
                                             ' ids whose current values feed this query.
@@ -1456,7 +1456,7 @@ Partial Public Class ProfileProperty
                                         bolisLeadprop = False
                                     Else
                                         For Each drprop As DataRow In dtExt_prop.Rows
-                                            If CStr(drprop("PROPERTYIDS")).Contains(PID) Then
+                                            If CStr(drprop("PROPERTYIDS")).Split(","c).Contains(PID) Then
                                                 bolisLeadprop = True
                                             End If
                                         Next
