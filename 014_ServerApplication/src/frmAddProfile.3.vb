@@ -391,14 +391,14 @@ Partial Public Class frmAddProfile
                 dtProp.Rows(j)("EXTERNALID") = ""
                 dtProp.Rows(j)("EDITFIELD") = ImageService.Images(0)
                 For Int_i = 0 To dt_exttable.Rows.Count - 1
-                    ' PROPERTYIDS can hold several IDs; a property matches when its ID text
-                    ' appears anywhere in it. INDEXRELATION is compared as the text "False" or
+                    ' PROPERTYIDS can hold several IDs, comma-separated; a property matches when its
+                    ' ID is one of them. INDEXRELATION is compared as the text "False" or
                     ' "True", so a null value matches neither case. The first matching rule wins.
-                    If dt_exttable.Rows(Int_i)("PROPERTYIDS").ToString.Contains(dtProp.Rows(j)("PROPERTYID").ToString) And dt_exttable.Rows(Int_i)("INDEXRELATION").ToString = "False" Then
+                    If dt_exttable.Rows(Int_i)("PROPERTYIDS").ToString.Split(","c).Contains(dtProp.Rows(j)("PROPERTYID").ToString) And dt_exttable.Rows(Int_i)("INDEXRELATION").ToString = "False" Then
                         dtProp.Rows(j)("EXTERNALID") = dt_exttable.Rows(Int_i)("ID").ToString
                         dtProp.Rows(j)("EDITFIELD") = Me.ImageService.Images(1)
                         Exit For
-                    ElseIf dt_exttable.Rows(Int_i)("PROPERTYIDS").ToString.Contains(dtProp.Rows(j)("PROPERTYID").ToString) And dt_exttable.Rows(Int_i)("INDEXRELATION").ToString = "True" Then
+                    ElseIf dt_exttable.Rows(Int_i)("PROPERTYIDS").ToString.Split(","c).Contains(dtProp.Rows(j)("PROPERTYID").ToString) And dt_exttable.Rows(Int_i)("INDEXRELATION").ToString = "True" Then
                         dtProp.Rows(j)("EXTERNALID") = dt_exttable.Rows(Int_i)("ID").ToString
                         dtProp.Rows(j)("DEPENDSON") = dt_exttable.Rows(Int_i)("DEPENDENTON").ToString
                         Exit For

@@ -500,7 +500,7 @@ Partial Public Class frmAddProfile
             For Each p As DataRow In dtProp.Rows
                 p("EXTERNALID") = "" : p("EDITFIELD") = ImageService.Images(0)
                 For Each r As DataRow In dt_exttable.Rows
-                    If r("PROPERTYIDS").ToString.Contains(p("PROPERTYID").ToString) Then
+                    If r("PROPERTYIDS").ToString.Split(","c).Contains(p("PROPERTYID").ToString) Then
                         p("EXTERNALID") = r("ID").ToString
                         If r("INDEXRELATION").ToString = "True" Then p("DEPENDSON") = r("DEPENDENTON").ToString Else p("EDITFIELD") = ImageService.Images(1)
                         Exit For

@@ -758,10 +758,10 @@ Public Class frmDynamicIndex
                 If dt.Rows(k).Item("DATA TYPE").ToString.ToUpper(Cl_En) = "EXTERNAL" Then
                 Else
                     For r As Integer = 0 To dt_ext.Rows.Count - 1
-                        ' A field is withheld when another rule's PROPERTYIDS contains its ID as a
-                        ' substring. The current rule is skipped only when ruleID equals that
+                        ' A field is withheld when another rule's PROPERTYIDS lists its ID. The
+                        ' current rule is skipped only when ruleID equals that
                         ' rule's upper-cased ID, so the rule's own fields stay available to it.
-                        If dt_ext.Rows(r).Item("PROPERTYIDS").ToString.ToUpper(Cl_En).Contains(dt.Rows(k).Item("PROPERTYID").ToString.ToUpper(Cl_En)) And ruleID <> dt_ext.Rows(r).Item("ID").ToString.ToUpper(Cl_En) Then
+                        If dt_ext.Rows(r).Item("PROPERTYIDS").ToString.ToUpper(Cl_En).Split(","c).Contains(dt.Rows(k).Item("PROPERTYID").ToString.ToUpper(Cl_En)) And ruleID <> dt_ext.Rows(r).Item("ID").ToString.ToUpper(Cl_En) Then
                             blnProp = True
                             Exit For
                         End If
@@ -866,7 +866,7 @@ Public Class frmDynamicIndex
                         For k As Integer = 0 To dt_ext.Rows.Count - 1
                             ' This is a substring test on the comma list. After the rewrite above
                             ' it includes this rule's own remaining mappings.
-                            If dt_ext.Rows(k).Item("PROPERTYIDS").ToString.ToUpper(Cl_En).Trim.ToString.Contains(dtAssignProp.Rows(assignRow)("PROPERTYID").ToString.ToUpper(Cl_En).Trim) Then
+                            If dt_ext.Rows(k).Item("PROPERTYIDS").ToString.ToUpper(Cl_En).Trim.ToString.Split(","c).Contains(dtAssignProp.Rows(assignRow)("PROPERTYID").ToString.ToUpper(Cl_En).Trim) Then
                                 blnProp1 = True
                             End If
                         Next
