@@ -494,6 +494,17 @@ namespace EvlaVia
                     dt.Rows.Add(exts[(int)f], names[(int)f]);
             return dt;
         }
+
+        /// <summary>The name an upload is stored under in Upload: a GUID before the file's own name, so two uploads of one
+        /// name don't meet, and ".upload" after an extension the server runs (other files keep their extension: the import
+        /// reads the document type and thumbnail from it).</summary>
+        public static string UploadName(string fileName)
+        {
+            string name = Guid.NewGuid().ToString("N") + Path.GetFileName(fileName);
+            if (Array.IndexOf(new[] { ".asax", ".ascx", ".ashx", ".asmx", ".asp", ".aspx", ".axd", ".config", ".cshtml", ".rem", ".soap", ".svc", ".vbhtml" }, Path.GetExtension(name).ToLowerInvariant()) >= 0)
+                name += ".upload";
+            return name;
+        }
         #endregion
 
         #region workflow users

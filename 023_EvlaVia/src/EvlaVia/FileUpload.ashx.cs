@@ -17,10 +17,7 @@ namespace EvlaVia
                 HttpPostedFile postedFile = files[key];
                 if (postedFile.ContentLength > 0)
                 {
-                    string fileName = Guid.NewGuid().ToString("N") + Path.GetFileName(postedFile.FileName);
-                    // Other files keep their extension: the import reads the document type and thumbnail from it.
-                    if (Array.IndexOf(new[] { ".asax", ".ascx", ".ashx", ".asmx", ".asp", ".aspx", ".axd", ".config", ".cshtml", ".rem", ".soap", ".svc", ".vbhtml" }, Path.GetExtension(fileName).ToLowerInvariant()) >= 0)
-                        fileName += ".upload";
+                    string fileName = Common.UploadName(postedFile.FileName);
                     string strMapPath = context.Server.MapPath(string.Format(@"{0}\{1}", "Upload", fileName));
                     postedFile.SaveAs(strMapPath);
                     UploadingUtils.RemoveFileWithDelay(fileName, strMapPath, 60);

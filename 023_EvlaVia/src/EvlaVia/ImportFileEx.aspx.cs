@@ -2933,9 +2933,7 @@ namespace EvlaVia
         {
             try
             {
-                string millisecond = Guid.NewGuid().ToString("N") + Path.GetFileName(e.UploadedFile.FileName);
-                if (Array.IndexOf(new[] { ".asax", ".ascx", ".ashx", ".asmx", ".asp", ".aspx", ".axd", ".config", ".cshtml", ".rem", ".soap", ".svc", ".vbhtml" }, Path.GetExtension(millisecond).ToLowerInvariant()) >= 0)
-                    millisecond += ".upload";
+                string millisecond = Common.UploadName(e.UploadedFile.FileName);
                 string fullPath = Server.MapPath("~/Upload/" + millisecond);//upload file path
                 e.UploadedFile.SaveAs(fullPath);//save the uploaded file to get file path.
 

@@ -32,9 +32,7 @@ namespace EvlaVia
             {
                 if (Request.Files.Count >0 && Request["FolderID"] != null)
                 {
-                    string strCD = Guid.NewGuid().ToString("N") + Path.GetFileName(Request.Files[0].FileName);
-                    if (Array.IndexOf(new[] { ".asax", ".ascx", ".ashx", ".asmx", ".asp", ".aspx", ".axd", ".config", ".cshtml", ".rem", ".soap", ".svc", ".vbhtml" }, Path.GetExtension(strCD).ToLowerInvariant()) >= 0)
-                        strCD += ".upload";
+                    string strCD = Common.UploadName(Request.Files[0].FileName);
                     string strFile = Request.Files[0].FileName;
 
                     Request.Files[0].SaveAs(Server.MapPath("~/Upload/" + strCD));

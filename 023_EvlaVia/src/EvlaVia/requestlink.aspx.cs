@@ -517,9 +517,7 @@ namespace EvlaVia
             {
                 string strFileNamePath;
 
-                string tempfile = Guid.NewGuid().ToString("N") + System.IO.Path.GetFileName(e.UploadedFile.FileName);
-                if (Array.IndexOf(new[] { ".asax", ".ascx", ".ashx", ".asmx", ".asp", ".aspx", ".axd", ".config", ".cshtml", ".rem", ".soap", ".svc", ".vbhtml" }, System.IO.Path.GetExtension(tempfile).ToLowerInvariant()) >= 0)
-                    tempfile += ".upload";
+                string tempfile = Common.UploadName(e.UploadedFile.FileName);
 
                 strFileNamePath = Server.MapPath("~/Upload/" + tempfile);
 
