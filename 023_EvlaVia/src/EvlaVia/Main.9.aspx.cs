@@ -139,7 +139,7 @@ namespace EvlaVia
                         // gets the group separator. With no transitions the index lands on the
                         // TAKEACTION header, which already begins no group, and it then starts
                         // one.
-                        OM_Menu.Items[OM_Menu.Items.Count - _step.STEPTRANSITIONS.Count].BeginGroup = true;
+                        OM_Menu.Items[OM_Menu.Items.Count - Math.Max(_step.STEPTRANSITIONS.Count, 1)].BeginGroup = true;
 
                         objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                         objDB.OpenConnection();
