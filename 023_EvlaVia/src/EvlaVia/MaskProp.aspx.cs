@@ -114,9 +114,9 @@ namespace EvlaVia
                         else
                         {
                             // When editing, the duplicate check leaves out the mask's own row. It
-                            // counts only masks of the same stored MASKTYPE. A new mask is checked
+                            // counts only masks of type RegEx, the type the save stores. A new mask is checked
                             // against every mask name of any type.
-                            iMask = Convert.ToInt32(objDB.cmdExecuteScalar("SELECT COUNT(MASKNAME ) FROM MASK WHERE MASKNAME='" + txtMaskName.Text.Trim().Replace("'", "''") + "' AND MASKID<>'" + MaskID.Replace("'", "''") + "' AND MASKTYPE='" + masktype.Replace("'", "''") + "'", false).ToString());
+                            iMask = Convert.ToInt32(objDB.cmdExecuteScalar("SELECT COUNT(MASKNAME ) FROM MASK WHERE MASKNAME='" + txtMaskName.Text.Trim().Replace("'", "''") + "' AND MASKID<>'" + MaskID.Replace("'", "''") + "' AND MASKTYPE='RegEx'", false).ToString());
                         }
 
 
