@@ -34,18 +34,15 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack == true)
-                {
-                    // Check if user is valid  
-                    Common.CheckUserLogin();
-                }
+                // Check if user is valid  
+                Common.CheckUserLogin();
 
                 string DirectoryPath = Guid.NewGuid().ToString() + '/';
                 System.IO.Directory.CreateDirectory(Server.MapPath("Temp/" + DirectoryPath));              
 
                 DataTable dtFileDetail = FileDetails(Request["FID"]);
 
-                if (dtFileDetail.Rows.Count > 0)
+                if (dtFileDetail != null && dtFileDetail.Rows.Count > 0)
                 {
                     byte[] bytFileContent = (byte[])dtFileDetail.Rows[0]["DOCUMENT"];
                     FileStream objFileStream = new FileStream(Server.MapPath("Temp/" + DirectoryPath + "/" + dtFileDetail.Rows[0]["FILENAME"].ToString()), FileMode.Create);
