@@ -1792,7 +1792,7 @@ namespace EvlaVia
                 alDataType.Clear();
                 alObjSize.Clear();
 
-                GridViewDataColumn Check_Column1 = (GridViewDataColumn)this.gvProfile.Columns["DEFAULTSECTION"] as GridViewDataColumn;
+                GridViewDataColumn Check_Column1 = (GridViewDataColumn)this.gvSection.Columns["DEFAULTSECTION"] as GridViewDataColumn;
                 for (int j1 = 0; j1 <= gvSection.VisibleRowCount - 1; j1++)
                 {
                     alParamName.Add("SECTIONNAME");
@@ -1894,6 +1894,7 @@ namespace EvlaVia
             clsSQLDBOperation objDB = new clsSQLDBOperation(Common.GetConnStr());
             objDB.OpenConnection();
             dt = objDB.cmdDataTable("SELECT S from DOCID_GETCURRENTPOSITION ('" + (strfid ?? "").Replace("'", "''") + "')");
+            objDB.closeConnection();
             if (strfid == "FD99999999")
             {
                 if (dt.Rows.Count > 0)
