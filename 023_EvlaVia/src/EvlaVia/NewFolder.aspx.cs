@@ -85,8 +85,11 @@ namespace EvlaVia
 
                     DBOperation.clsSQLDBOperation objdb = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                     objdb.OpenConnection();
+                    DataTable dtF;
+                    try
+                    {
 
-                    DataTable dtF = objdb.cmdDataTable("SELECT FT.TEMPLATEID,FT.TEMPLATENAME,FS.ACTUALICON ICONID,FS.FOLDERDESC,FS.NOTES FROM CABINETRESTRICTION C INNER JOIN FOLDERTEMPLATEMASTER FT ON C.TEMPLATEID=FT.TEMPLATEID " +
+                    dtF = objdb.cmdDataTable("SELECT FT.TEMPLATEID,FT.TEMPLATENAME,FS.ACTUALICON ICONID,FS.FOLDERDESC,FS.NOTES FROM CABINETRESTRICTION C INNER JOIN FOLDERTEMPLATEMASTER FT ON C.TEMPLATEID=FT.TEMPLATEID " +
                            " INNER JOIN FOLDERTEMPLATESTRUCTURE FS ON FS.FTID=FT.TEMPLATEID AND FS.FOLDERHEADER IS NULL " +
                            " WHERE C.FOLDERID='" + Request["PID"].Trim().ToString().Replace("'", "''") + "'");
 
@@ -137,7 +140,11 @@ namespace EvlaVia
                         imgIcon.ImageUrl = "images/folder/1.png";
                     }
 
+                    }
+                    finally
+                    {
                     objdb.closeConnection();
+                    }
                     using (ClsSection objSec = new ClsSection())
                     {
                         ViewState["DSSection"] = objSec.FillFolderSectionDDL(DDLSection, ParentID);
@@ -422,7 +429,7 @@ namespace EvlaVia
                         ClsProfile OBJ = new ClsProfile();
                         OBJ.blnShowDynProp = true;
                         OBJ.blnFillInherited = true;
-                        objProf.blndynamicfilename = true;
+                        OBJ.blndynamicfilename = true;
 
                         
                         OBJ.FillDepenPropVal(changedPropId, ChangedPropStatValue, ref alllist, ref dtPropValues, ref  dtValues, ref dsLookup);
@@ -1715,12 +1722,13 @@ namespace EvlaVia
                         ALParamType.Add(SqlDbType.NVarChar);
                         ALSize.Add(500);
 
-                        File.WriteAllBytes(Path.GetTempPath() + dtFolderStructure.Rows[i]["FILEFOLDERNAME"].ToString(), (Byte[])dtFolderStructure.Rows[i]["FILECONTENT"]);
-                        File.SetAttributes(Path.GetTempPath() + dtFolderStructure.Rows[i]["FILEFOLDERNAME"]?.ToString(), FileAttributes.Normal);
+                        string strTempFile = Path.GetTempPath() + Guid.NewGuid().ToString("N") + "_" + dtFolderStructure.Rows[i]["FILEFOLDERNAME"].ToString();
+                        File.WriteAllBytes(strTempFile, (Byte[])dtFolderStructure.Rows[i]["FILECONTENT"]);
+                        File.SetAttributes(strTempFile, FileAttributes.Normal);
 
                         Byte[] DOCUMENT = null;
                        
-                        DOCUMENT = Common.GetBytesFromFile(Path.GetTempPath() + dtFolderStructure.Rows[i]["FILEFOLDERNAME"].ToString());
+                        DOCUMENT = Common.GetBytesFromFile(strTempFile);
                         ALParamDS.Add("DOCUMENT");
                         ALVal.Add(DOCUMENT);
                         ALType.Add(1);
@@ -1756,7 +1764,8 @@ namespace EvlaVia
                         ALParamDS.Add("THUMBNAIL");
                         Double thumbSize = 0;
                         int? nullable = 0;
-                        Byte[] ThumbnailImage = Common.CreateThumbnailNew(Path.GetTempPath() + dtFolderStructure.Rows[i]["FILEFOLDERNAME"].ToString(), 170, 220, ref nullable, 1);
+                        Byte[] ThumbnailImage = Common.CreateThumbnailNew(strTempFile, 170, 220, ref nullable, 1);
+                        File.Delete(strTempFile);
                         if (ThumbnailImage != null)
                         {
                             ALVal.Add(ThumbnailImage);
@@ -1815,7 +1824,7 @@ namespace EvlaVia
                         if (Convert.ToBoolean(dtFolderStructure.Rows[i]["APPLYPARENTSECURITY"]))
                             ALVal.Add(dt.Rows[0]["SECURITYID"].ToString());
                         else
-                            ALVal.Add(dtFolderStructure.Rows[0]["SECURITYID"].ToString());
+                            ALVal.Add(dtFolderStructure.Rows[i]["SECURITYID"].ToString());
                         ALType.Add(1);
                         ALParamType.Add(SqlDbType.Char);
                         ALSize.Add(10);
@@ -1824,7 +1833,7 @@ namespace EvlaVia
                         if (Convert.ToBoolean(dtFolderStructure.Rows[i]["APPLYPARENTAUDIT"]))
                             ALVal.Add(dt.Rows[0]["AUDITID"].ToString());
                         else
-                            ALVal.Add(dtFolderStructure.Rows[0]["AUDITID"].ToString());
+                            ALVal.Add(dtFolderStructure.Rows[i]["AUDITID"].ToString());
                         ALType.Add(1);
                         ALParamType.Add(SqlDbType.Char);
                         ALSize.Add(10);
@@ -2070,7 +2079,7 @@ namespace EvlaVia
                         ALSize.Add(10);
 
                         ALParamDS.Add("HASHCODEB");
-                        string fileext = System.IO.Path.GetExtension(Path.GetExtension(dtFolderStructure.Rows[i]["FILEFOLDERNAME"].ToString()));
+                        string fileext = System.IO.Path.GetExtension(Path.GetExtension(dtFolderStructure.Rows[i]["FILEFOLDERNAME"].ToString())).ToUpper();
                         if (fileext == ".MSG" || fileext == ".EML")
                         {
                             string msgId = Common.GetMsgId(DOCUMENT, fileext);
@@ -2153,7 +2162,7 @@ namespace EvlaVia
                         if (Convert.ToBoolean(dtFolderStructure.Rows[i]["APPLYPARENTSECURITY"]))
                             ALVal.Add(dt.Rows[0]["SECURITYID"].ToString());
                         else
-                            ALVal.Add(dtFolderStructure.Rows[0]["SECURITYID"].ToString());
+                            ALVal.Add(dtFolderStructure.Rows[i]["SECURITYID"].ToString());
                         ALType.Add(1);
                         ALParamType.Add(SqlDbType.Char);
                         ALSize.Add(10);
@@ -2177,7 +2186,7 @@ namespace EvlaVia
                         if (Convert.ToBoolean(dtFolderStructure.Rows[i]["APPLYPARENTPROFILE"]))
                             ALVal.Add(dt.Rows[0]["PROFILEID"].ToString());
                         else
-                            ALVal.Add(dtFolderStructure.Rows[0]["PROFILEID"].ToString());
+                            ALVal.Add(dtFolderStructure.Rows[i]["PROFILEID"].ToString());
                         ALType.Add(1);
                         ALParamType.Add(SqlDbType.Char);
                         ALSize.Add(10);
@@ -2200,7 +2209,7 @@ namespace EvlaVia
                         if (Convert.ToBoolean(dtFolderStructure.Rows[i]["APPLYPARENTAUDIT"]))
                             ALVal.Add(dt.Rows[0]["AUDITID"].ToString());
                         else
-                            ALVal.Add(dtFolderStructure.Rows[0]["AUDITID"].ToString());
+                            ALVal.Add(dtFolderStructure.Rows[i]["AUDITID"].ToString());
                         ALType.Add(1);
                         ALParamType.Add(SqlDbType.Char);
                         ALSize.Add(10);
@@ -2537,7 +2546,7 @@ namespace EvlaVia
             }
             catch (Exception ex)
             {
-                Common.Error_Display(ex);
+                throw;
             }
         }
 
