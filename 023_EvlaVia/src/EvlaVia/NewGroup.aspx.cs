@@ -142,16 +142,16 @@ namespace EvlaVia
                             }
 
 
-                            if (DsGroups.Tables[0].Rows.Count > 0)
+                            if (DsGroups.Tables[1].Rows.Count > 0)
                             {
-                                if (DsGroups.Tables[0].Rows[0]["READONLYUSER"].ToString() == "True")
+                                if (DsGroups.Tables[1].Rows[0]["READONLYGROUP"].ToString() == "True")
                                 {
                                     DevExpress.Web.ASPxCheckBox tmpchk = (DevExpress.Web.ASPxCheckBox)((DevExpress.Web.MenuItem)mnuReadOnly.Items[0]).FindControl("chkReadOnly");
                                     tmpchk.Checked = true;
                                     ReadOnlySetting();
                                 }
                             }
-                            else
+                            else if (ACTIONTYPE != 1)
                             {
                                 DevExpress.Web.ASPxCheckBox tmpchk = (DevExpress.Web.ASPxCheckBox)((DevExpress.Web.MenuItem)mnuReadOnly.Items[0]).FindControl("chkReadOnly");
                                 tmpchk.Checked = false;
@@ -273,6 +273,11 @@ namespace EvlaVia
                         }
                         catch (Exception ex)
                         {
+                            if (DB != null)
+                            {
+                                DB.closeConnection();
+                                DB.Dispose();
+                            }
                             Common.Error_Display(ex);
                         }
                     }
@@ -540,6 +545,10 @@ namespace EvlaVia
                     }
                     mnuRightSecurity.Enabled = true;
                     mnuSecurity.Enabled = true;
+                    for (int i = 0; i <= 2; i++)
+                    {
+                        (((DevExpress.Web.MenuItem)mnuSecurity.Items[0]).FindControl("chkSec" + i) as DevExpress.Web.ASPxCheckBox).ClientEnabled = true;
+                    }
 
                     for (int i = 0; i <= 2; i++)
                     {
