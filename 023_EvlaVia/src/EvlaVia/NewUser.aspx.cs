@@ -519,6 +519,7 @@ namespace EvlaVia
                     }
                 }
                 this.ViewState["dsuser"] = dsuser;
+                this.ViewState["blnaddevryonegroup"] = blnaddevryonegroup;
             }
             catch (Exception q)
             {
@@ -654,11 +655,14 @@ namespace EvlaVia
         {
             try
             {
-                ManagementObjectSearcher searcher = new ManagementObjectSearcher(
+                using (ManagementObjectSearcher searcher = new ManagementObjectSearcher(
                    string.Format("select name, startname from Win32_Service where name = '{0}'",
-                   serName));
-                foreach (ManagementObject service in searcher.Get())
-                    return Convert.ToString(service["startname"].ToString());
+                   serName)))
+                using (ManagementObjectCollection results = searcher.Get())
+                {
+                    foreach (ManagementObject service in results)
+                        return Convert.ToString(service["startname"].ToString());
+                }
             }
             catch (Exception err)
             {
@@ -688,15 +692,16 @@ namespace EvlaVia
             }
             catch (Exception)
             {
+                throw;
             }
         }
 
         protected bool GetUserAD()
         {
-            ADGETDATA();
             bool blnres;
             try
             {
+                ADGETDATA();
                 if (!ADEnabled)
                 {
                     Common.ShowMessage(Resources.Resource.Title_Melranex, Common.GetMessage("A110"));
@@ -909,7 +914,7 @@ namespace EvlaVia
                 {
                     if (clbxGroups.Items[index].Value.ToString() == "GR0001")
                     {
-                        if (Request["USERID"].ToString() == "UR0001")
+                        if (Request["USERID"] == "UR0001")
                         {
                             clbxGroups.Items[index].Selected = true;
                             ASPxCheckBox chkWeb = (ASPxCheckBox)mnuUserOptions.Items[0].FindControl("chkUserOptions1");
@@ -1396,6 +1401,7 @@ namespace EvlaVia
                     strGroup = strGroup + clbxGroups.SelectedValues[i] + ",";
                 }
 
+                blnaddevryonegroup = Convert.ToBoolean(this.ViewState["blnaddevryonegroup"]);
                 if (blnaddevryonegroup && !chkReadOnly.Checked)
                 {
                     strGroup = strGroup + "GR0000" + ",";
