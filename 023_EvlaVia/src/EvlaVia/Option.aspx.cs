@@ -191,6 +191,7 @@ namespace EvlaVia
             {
                 // Runs even after an error, so the client-side wait window is always hidden.
                 ScriptManager.RegisterClientScriptBlock(this, this.GetType(), "alert", "HideProcessWindow();", true);
+                CloseDB();
             }
         }
         protected void btnOk_Click(object sender, EventArgs e)
@@ -238,9 +239,15 @@ namespace EvlaVia
                 // still form valid SQL.
                 string sqlcmd = String.Format("UPDATE USERMASTER SET FULLNAME ='{0}', EMAIL ='{1}',USERDESC ='{2}' WHERE USERID='{3}'",
                   txtFullName.Text.Replace("'", "''"), txtEmail.Text.Replace("'", "''"), txtDescription.Text.Replace("'", "''"), clsAppSetting.ApplicationSetting.UserID);
-                clsDB.cmdExecuteNonQuery(sqlcmd, null, null, null, null);
-                clsDB.closeConnection();
-                clsDB.Dispose();
+                try
+                {
+                    clsDB.cmdExecuteNonQuery(sqlcmd, null, null, null, null);
+                }
+                finally
+                {
+                    clsDB.closeConnection();
+                    clsDB.Dispose();
+                }
                 // The client closes the options window only after the save has succeeded. On an
                 // error the catch block displays it instead.
                 ScriptManager.RegisterClientScriptBlock(this, this.GetType(), "closeWindow", "OnCloseClick();", true);
@@ -373,6 +380,10 @@ namespace EvlaVia
             {
                 Common.Error_Display(ex);
             }
+            finally
+            {
+                CloseDB();
+            }
         }
         /// <summary>
         /// These column names must match those that myShare fills and that the grid binds to.
@@ -459,6 +470,16 @@ namespace EvlaVia
             return sqlcmd;
         }
 
+        private void CloseDB()
+        {
+            if (objDB != null)
+            {
+                objDB.closeConnection();
+                objDB.Dispose();
+                objDB = null;
+            }
+        }
+
         protected void btnDelete_Click(object sender, EventArgs e)
         {
             // Same parsing as the postback branch in Page_Load: the token is the first
@@ -466,7 +487,14 @@ namespace EvlaVia
             string strid = Request[postEventArgumentID].Replace("DELETESHARE##", "").Split(new string[] { "##" }, StringSplitOptions.None)[0];
             objDB = new clsSQLDBOperation(Common.GetConnStr());
             objDB.OpenConnection();
-            objDB.cmdExecuteNonQuery(BuildDeleteShareCommand(strid), null, null, null, null);
+            try
+            {
+                objDB.cmdExecuteNonQuery(BuildDeleteShareCommand(strid), null, null, null, null);
+            }
+            finally
+            {
+                CloseDB();
+            }
 
             DataTable dt = new DataTable();
             dt = (DataTable)ViewState["dtTable"];
