@@ -85,8 +85,6 @@ namespace EvlaVia
                     // several rows, the last row wins. If it returns none, every control keeps its
                     // markup default.
                     DataSet dsSaveOptions = objDB.cmdDataset("SELECT SSNO,SSNAME,CONDFLG,SFNAME,SDESC,SCONT,SVERSION,SPATH,FILECREATED,CHECKEDBY,CONVERT(VARCHAR,FROM_DT,101)AS FROM_DT,CONVERT(VARCHAR,[THROUGH_DT],101) AS THROUGH_DT,FILEMODE,DAYS,SIZEMODE,FSIZE,OWNERID,SPROFILE,STEXT,VERSION,SEARCHTEXT,SNOTE,FLAGNAME,SFOLDERFILE,SOWNER,SECURITY,TYPEOFSEARCH,SRCH_IN_CURNT_FOLDER,ARCHIVED,PS_CRDTCRITERIA,PS_CRDTVALUE,PS_MDDTCRITERIA,PS_MDDTVALUE,PS_TEXTINFILE,PS_DOCID  FROM SAVESEARCH WHERE SSNO ='" + SqlText(clsAppSetting.ApplicationSetting.UserID) + "'");
-                    objDB.closeConnection();
-                    objDB.Dispose();
                     foreach (DataRow dr in dsSaveOptions.Tables[0].Rows)
                     {
 
@@ -365,9 +363,9 @@ namespace EvlaVia
                             }
                         }
                         dsAssgProp.Tables[0].AcceptChanges();
-                        // When the table holds fewer rows than 10 plus the property count, the
+                        // When the table holds fewer rows than 13 plus the property count, the
                         // columns not yet present are appended as unassigned.
-                        if (dsAssgProp.Tables[0].Rows.Count < 10 + dtprop.Rows.Count)
+                        if (dsAssgProp.Tables[0].Rows.Count < 13 + dtprop.Rows.Count)
                         {
                             ADD_ADDITIONAL_COLUMNS(dtprop);
                         }
@@ -376,6 +374,8 @@ namespace EvlaVia
                     // work on the same rows without going back to the database.
                     this.ViewState["DSCOLUMNCHOOSER"] = dsAssgProp;
                     SET_GRID();
+                    objDB.closeConnection();
+                    objDB.Dispose();
                 }
                 else if (Request[postEventArgumentID].ToString() == "SaveOpt")
                 {
@@ -1004,6 +1004,11 @@ namespace EvlaVia
             catch (Exception ex)
             {
                 Common.Error_Display(ex);
+                if (objDB != null)
+                {
+                    objDB.closeConnection();
+                    objDB.Dispose();
+                }
             }
         }
         /// <summary>
@@ -1025,7 +1030,7 @@ namespace EvlaVia
                 dtdefcol.Columns.Add("ORDERID", System.Type.GetType("System.Double"));
                 dtdefcol.Columns["FILE ATTRIBUTES"].Caption = Resources.Resource.FileAttrib;
                 dtdefcol.Columns.Add("ASSIGNED", System.Type.GetType("System.Boolean"));
-                DataColumn[] pkdefcol = new DataColumn[2];
+                DataColumn[] pkdefcol = new DataColumn[1];
                 pkdefcol[0] = dtdefcol.Columns["PROPERTYID"];
                 dtdefcol.PrimaryKey = pkdefcol;
                 dsAssgProp.Tables.Add(dtdefcol);
