@@ -49,7 +49,7 @@ namespace EvlaVia
                     dtUsers = GetOUUserListings(ADServer, distinguishedName);
                     Session["dtUsers"] = dtUsers;
 
-                    ScriptManager.RegisterStartupScript(this, typeof(Page), "Alert", "CloseOUListing('" + ouName + "','" + distinguishedName + "')", true);
+                    ScriptManager.RegisterStartupScript(this, typeof(Page), "Alert", "CloseOUListing('" + HttpUtility.JavaScriptStringEncode(ouName) + "','" + HttpUtility.JavaScriptStringEncode(distinguishedName) + "')", true);
                 }
 
             }
@@ -133,16 +133,20 @@ namespace EvlaVia
                         
                             drow = dtOUs.NewRow();
 
-                            drow["OUNAME"] = result.GetDirectoryEntry().Properties["name"].Value;                      
+                            string distName;
+                            using (DirectoryEntry entry = result.GetDirectoryEntry())
+                            {
+                                drow["OUNAME"] = entry.Properties["name"].Value;
 
-                            string distName = result.GetDirectoryEntry().Properties["distinguishedName"].Value.ToString();
+                                distName = entry.Properties["distinguishedName"].Value.ToString();
+                            }
 
                             drow["DISTINGUISHEDNAME"] = distName;
 
                             string[] paths = distName.Split(',');
                             Array.Reverse(paths);
                             distName = "";
-                            for (int i = 2; i <= paths.Length - 1; i++)
+                            for (int i = dcs.Length; i <= paths.Length - 1; i++)
                             {
                                 distName = distName + paths[i].ToString().Replace("OU=", "") + "/";
                             }
@@ -197,8 +201,9 @@ namespace EvlaVia
         {
             try
             {
-                PrincipalContext ctx = new PrincipalContext(ContextType.Domain, domain, ouName);
-                UserPrincipal qbeUser = new UserPrincipal(ctx);
+                using (PrincipalContext ctx = new PrincipalContext(ContextType.Domain, domain, ouName))
+                using (UserPrincipal qbeUser = new UserPrincipal(ctx))
+                {
 
 
                 ///this is for search
@@ -212,17 +217,22 @@ namespace EvlaVia
                 dtUserListing.Columns.Add("FULLNAME");
                 dtUserListing.Columns.Add("EMAILADDRESS");
                 DataRow dr;
-                DirectoryEntry de = new DirectoryEntry();
+                DirectoryEntry de;
 
-                foreach (var found in pS.FindAll())
+                using (pS)
+                using (PrincipalSearchResult<Principal> results = pS.FindAll())
+                foreach (var found in results)
                 {
-                    dr = dtUserListing.NewRow();
-                    de = (found.GetUnderlyingObject() as DirectoryEntry);
+                    using (found)
+                    {
+                        dr = dtUserListing.NewRow();
+                        de = (found.GetUnderlyingObject() as DirectoryEntry);
 
-                    dr["USERNAME"] = de.Properties["SAMAccountName"].Value;
-                    dr["FULLNAME"] = de.Properties["CN"].Value;
-                    dr["EMAILADDRESS"] = de.Properties["MAIL"].Value;
-                    dtUserListing.Rows.Add(dr);
+                        dr["USERNAME"] = de.Properties["SAMAccountName"].Value;
+                        dr["FULLNAME"] = de.Properties["CN"].Value;
+                        dr["EMAILADDRESS"] = de.Properties["MAIL"].Value;
+                        dtUserListing.Rows.Add(dr);
+                    }
                 }
 
 
@@ -230,6 +240,7 @@ namespace EvlaVia
 
                 dtUserListing.AcceptChanges();
                 return dtUserListing;
+                }
             }
             catch (Exception)
             {
