@@ -106,12 +106,17 @@ namespace EvlaVia
 
                 DataTable dt = new DataTable();
                 objDB = new clsSQLDBOperation(Common.GetConnStr());
-                objDB.OpenConnection();
-                dt = objDB.storeProcedureDataTable("USERLIST", arrParam, arrValue);
-                this.ViewState["dtUser"] = dt;
-
-                objDB.closeConnection();
-                objDB.Dispose();
+                try
+                {
+                    objDB.OpenConnection();
+                    dt = objDB.storeProcedureDataTable("USERLIST", arrParam, arrValue);
+                    this.ViewState["dtUser"] = dt;
+                }
+                finally
+                {
+                    objDB.closeConnection();
+                    objDB.Dispose();
+                }
             }
             catch (Exception ex)
             {
@@ -151,14 +156,20 @@ namespace EvlaVia
                 arrValue.Add(1);
 
                 objDB = new clsSQLDBOperation(Common.GetConnStr());
-                objDB.OpenConnection();
-                objDB.storeProcedureNonQuery("UPDATEOWNER", arrParam, arrValue);
-                objDB.closeConnection();
-                objDB.Dispose();
+                try
+                {
+                    objDB.OpenConnection();
+                    objDB.storeProcedureNonQuery("UPDATEOWNER", arrParam, arrValue);
+                }
+                finally
+                {
+                    objDB.closeConnection();
+                    objDB.Dispose();
+                }
 
                 if (chkOwnerShip.Checked)
                 {
-                    ScriptManager.RegisterClientScriptBlock(this.Page, this.GetType(), "", "window.parent.closeOwnerShipForm('','" + cmbUser.Text.ToString() + "','" + cmbUser.Value + "');", true);
+                    ScriptManager.RegisterClientScriptBlock(this.Page, this.GetType(), "", "window.parent.closeOwnerShipForm('','" + HttpUtility.JavaScriptStringEncode(cmbUser.Text.ToString()) + "','" + cmbUser.Value + "');", true);
                 }
                 else
                 {
