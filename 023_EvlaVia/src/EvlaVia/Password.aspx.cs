@@ -58,8 +58,9 @@ namespace EvlaVia
                 }
 
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                Common.Error_Display(ex);
             }
         }
 
