@@ -36,7 +36,7 @@ namespace EvlaVia
                 if (!this.IsPostBack)
                 {
                     lblTitle.Text = String.IsNullOrEmpty(Request["TaskTitle"]) ? null : Request["TaskTitle"];
-                    lnkAlert.Text = String.IsNullOrEmpty(Request["TaskContent"]) ? null : Request["TaskContent"];
+                    lnkAlert.Text = String.IsNullOrEmpty(Request["TaskContent"]) ? null : HttpUtility.HtmlEncode(Request["TaskContent"]);
                     hdnTaskID.Value = string.IsNullOrEmpty(Request["TaskId"]) ? null : Request["TaskId"];
                     hdnEventID.Value = String.IsNullOrEmpty(Request["EventId"]) ? null : Request["EventId"];
                     EventType = String.IsNullOrEmpty(Request["EventType"]) ? null : Request["EventType"];
@@ -44,9 +44,15 @@ namespace EvlaVia
                     {
                         clsSQLDBOperation objSQLDBOp = new clsSQLDBOperation(Common.GetConnStr());
                         objSQLDBOp.OpenConnection();
-                        objSQLDBOp.cmdExecuteNonQuery(string.Format("UPDATE EVENTNOTIFICATION SET EVENTSTATUS='S' WHERE EVENTID={0}", Convert.ToInt64(hdnEventID.Value)), null, null, null, null);
-                        objSQLDBOp.closeConnection();
-                        objSQLDBOp.Dispose();
+                        try
+                        {
+                            objSQLDBOp.cmdExecuteNonQuery(string.Format("UPDATE EVENTNOTIFICATION SET EVENTSTATUS='S' WHERE EVENTID={0}", Convert.ToInt64(hdnEventID.Value)), null, null, null, null);
+                        }
+                        finally
+                        {
+                            objSQLDBOp.closeConnection();
+                            objSQLDBOp.Dispose();
+                        }
                     }
                     hdnOpenTaskInNewPage.Value = ((JalraVex.MelranexUserSettings.UserSettings)HttpContext.Current.Session["objUserSettings"]).GetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.TASKEDITMODE, null).ToString().ToUpper(Common.getculture());
 
