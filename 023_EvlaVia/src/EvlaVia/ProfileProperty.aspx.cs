@@ -70,6 +70,8 @@ namespace EvlaVia
                 return;
             }
             string strEventArgument = Request[postEventArgumentID].Trim();
+            if (!clsAppSetting.ApplicationSetting.getCREATEPROFILEPROPERTYright && (strEventArgument.Contains("DEL_PROF") || strEventArgument.StartsWith("DEL_PROP")))
+                return;
             if (strEventArgument.Contains("DEL_PROF"))
             {
                 string profileID = strEventArgument.Replace("DEL_PROF", "");
