@@ -181,6 +181,11 @@ namespace EvlaVia
                 else
                 {
 
+                    if (objDB != null)
+                    {
+                        objDB.closeConnection();
+                        objDB.Dispose();
+                    }
                     objDB = new clsSQLDBOperation(Common.GetConnStr());
                     objDB.OpenConnection();
                     string strSafeSID = SID.Replace("'", "''");
@@ -851,7 +856,7 @@ namespace EvlaVia
                                     if (row.Length != 0)
                                     {
                                         row[0]["CRITERIA"] = cmbCriteria.Value.ToString();
-                                        row[0]["VALUE"] = cmbDate.Value.ToString().Trim();
+                                        row[0]["VALUE"] = Convert.ToString(cmbDate.Value).Trim();
                                     }
                                 }
                             }
@@ -864,7 +869,7 @@ namespace EvlaVia
                                     if (row.Length != 0)
                                     {
                                         row[0]["CRITERIA"] = cmbCriteria.Value.ToString();
-                                        row[0]["VALUE"] = dtContPropValue.Value.ToString().Trim();
+                                        row[0]["VALUE"] = Convert.ToString(dtContPropValue.Value).Trim();
                                     }
                                 }
                             }
@@ -877,7 +882,7 @@ namespace EvlaVia
                                     if (row.Length != 0)
                                     {
                                         row[0]["CRITERIA"] = cmbCriteria.Value.ToString();
-                                        row[0]["VALUE"] = SpnPropValue.Value.ToString().Trim();
+                                        row[0]["VALUE"] = Convert.ToString(SpnPropValue.Value).Trim();
                                     }
                                 }
                             }
@@ -1719,8 +1724,16 @@ namespace EvlaVia
                         arrParamLen.Add(0);
                     }
                     objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
-                    objDB.OpenConnection();
-                    objDB.storeProcedureNonQuery("UPDATESAVESEARCH", arrFld,arrVal);
+                    try
+                    {
+                        objDB.OpenConnection();
+                        objDB.storeProcedureNonQuery("UPDATESAVESEARCH", arrFld,arrVal);
+                    }
+                    finally
+                    {
+                        objDB.closeConnection();
+                        objDB.Dispose();
+                    }
                     System.Web.UI.ScriptManager.RegisterClientScriptBlock(btnSaveRefinedCriteria, this.GetType(), "", "window.parent.UpdatemainSearch('SearchTreeSS')", true);
                 }
                 else
@@ -1738,6 +1751,8 @@ namespace EvlaVia
                         DataTable dtexternal = GetFileProfilePropertiesExternal();
                         dtP = ObjProfile.GetProfilePropertiesGridValues_External(GrdProfileProps, dtProperty, ref dtexternal);
                     }
+                    dsSaveSearch.Tables[0].Rows.Clear();
+                    dsSaveSearch.Tables[1].Rows.Clear();
                     Session["PPSearchProfile"] = dtP; FilldsSaveProfileSearch(ref dsSaveSearch, dt, dtP);
                     Session["DSSAVESEARCH"] = dsSaveSearch;
                     System.Web.UI.ScriptManager.RegisterClientScriptBlock(btnSaveRefinedCriteria, this.GetType(), "", "window.parent.ShowSaveSearch('" + this.SID + "#2')", true);
