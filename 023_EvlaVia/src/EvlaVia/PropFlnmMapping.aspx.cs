@@ -87,8 +87,8 @@ namespace EvlaVia
                                 string newname = Convert_Propname_ID(memoflnm.Text.Trim());
                                 i["FORMAT"] = newname;
                                 i["FORMATNAME"] = memoflnm.Text.Trim();
-                                // LOCKED is taken from the checkbox as is here, while fillmappings
-                                // shows the checkbox ticked when LOCKED is False.
+                                // LOCKED is taken from the checkbox as is here, and fillmappings
+                                // shows the checkbox ticked when LOCKED is True.
                                 i["LOCKED"] = chkFlnm.Checked;
                                 dt.Rows.Add(i);
                             }
@@ -563,9 +563,9 @@ namespace EvlaVia
                     if (dr.Length != 0)
                     {
                         memoflnm.Text = dr[0]["FORMATNAME"].ToString();
-                        // LOCKED False shows the checkbox ticked; any other value leaves it
+                        // LOCKED True shows the checkbox ticked; any other value leaves it
                         // unticked.
-                        if (dr[0]["LOCKED"].ToString() == "False")
+                        if (dr[0]["LOCKED"].ToString() == "True")
                         {
                             chkFlnm.Checked = true;
                         }
@@ -578,7 +578,7 @@ namespace EvlaVia
                     if (dr.Length != 0)
                     {
                         memofldesc.Text = dr[0]["FORMATNAME"].ToString();
-                        if (dr[0]["LOCKED"].ToString() == "False")
+                        if (dr[0]["LOCKED"].ToString() == "True")
                         {
                             chkFlds.Checked = true;
                         }
@@ -591,7 +591,7 @@ namespace EvlaVia
                     if (dr.Length != 0)
                     {
                         memoDocNotes.Text = dr[0]["FORMATNAME"].ToString();
-                        if (dr[0]["LOCKED"].ToString() == "False")
+                        if (dr[0]["LOCKED"].ToString() == "True")
                         {
                             chkdocnotes.Checked = true;
                         }
