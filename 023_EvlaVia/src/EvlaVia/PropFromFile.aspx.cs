@@ -58,7 +58,7 @@ namespace EvlaVia
             {
                 SubmissionID = UploadControlHelper.GenerateUploadedFilesStorageKey();
                 UploadControlHelper.AddUploadedFilesStorage(SubmissionID);
-                ViewState["DTCOL"] = null;
+                Session["DTCOL"] = null;
             }
             else
             {
@@ -166,7 +166,8 @@ namespace EvlaVia
                     throw new UnauthorizedAccessException();
                 }
 
-                StreamReader sr = new StreamReader(strFilePath);
+                using (StreamReader sr = new StreamReader(strFilePath))
+                {
                 string[] headers = sr.ReadLine().Split(',');
                 foreach (string header in headers)
                 {
@@ -181,6 +182,7 @@ namespace EvlaVia
                         dr[i] = rows[i].ToString().Trim();
                     }
                     dt.Rows.Add(dr);
+                }
                 }
 
                 return dt;
