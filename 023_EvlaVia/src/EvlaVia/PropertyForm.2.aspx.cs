@@ -1120,6 +1120,7 @@ namespace EvlaVia
                             popupSecurityTemplate.ShowOnPageLoad = false;
                         }
                         objclsDbOperation.storeProcedureNonQuery("DOCID_UPDATE_DELETION", paramListName, paramValuesName);
+                        objclsDbOperation.Dispose();
                         txtToken.ReadOnly = false;
                         txtToken.Text = "";
                         UpdateTab.Update();
@@ -1132,7 +1133,7 @@ namespace EvlaVia
             }
             finally
             {
-                System.Web.UI.ScriptManager.RegisterClientScriptBlock(this, this.GetType(), "alert", "HideProcessWindow();", true);
+                System.Web.UI.ScriptManager.RegisterClientScriptBlock(this, this.GetType(), "HideProcessWindow", "HideProcessWindow();", true);
             }
         }
         #endregion
