@@ -77,6 +77,8 @@ namespace EvlaVia
                             {
                                 clsSQLDBOperation objSQLOperation = new clsSQLDBOperation(Common.GetConnStr());
                                 objSQLOperation.OpenConnection();
+                                try
+                                {
 
 
                                 // Single quotes in the ID are doubled so that an ID containing one
@@ -112,9 +114,12 @@ namespace EvlaVia
                                 // regard to case, so "report.pdf" and "REPORT.PDF" both qualify.
                                 lblDigitalSign.ClientVisible = true;
                                 lblDigitalSignStatus.ClientVisible = true;
-                                // The connection is closed only when the query succeeds; an
-                                // exception above goes straight to the catch block.
+                                }
+                                finally
+                                {
+                                // The connection is closed whether or not the query succeeds.
                                 objSQLOperation.closeConnection();
+                                }
                                 //OCR Status
                                 int intOCRStatus;
                                 // A missing OCR flag is treated as 0, the first status, rather
