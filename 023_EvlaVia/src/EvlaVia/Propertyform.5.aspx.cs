@@ -455,9 +455,13 @@ public partial class PropertyForm : System.Web.UI.Page
                 foreach (object distprofileid in distinctRows)
                 {
                     if (!CheckMandatoryField(distprofileid.ToString(), dtAsgnProfileProperty))
+                    {
+                        objsql.closeConnection();
                         return "False";
+                    }
                 }
             }
+            objsql.closeConnection();
             return dtvalidation;
         }
         catch (Exception e)
@@ -543,7 +547,14 @@ public partial class PropertyForm : System.Web.UI.Page
         objSQL.OpenConnection();
         // The position comes from the DOCID_GETCURRENTPOSITION table function, and quotes in the
         // id are doubled. With no rows, both branches return an empty string.
-        dtPosition = objSQL.cmdDataTable("SELECT S from DOCID_GETCURRENTPOSITION ('" + (strfid ?? "").Replace("'", "''") + "')");
+        try
+        {
+            dtPosition = objSQL.cmdDataTable("SELECT S from DOCID_GETCURRENTPOSITION ('" + (strfid ?? "").Replace("'", "''") + "')");
+        }
+        finally
+        {
+            objSQL.closeConnection();
+        }
         if (strfid == "FD99999999")
         {
             if (dtPosition.Rows.Count > 0)
