@@ -192,7 +192,7 @@ namespace EvlaVia
 
             }
             finally{
-                System.Web.UI.ScriptManager.RegisterClientScriptBlock(this as System.Web.UI.Page, this.GetType(), "alert", "HideProcessWindow();", true);
+                System.Web.UI.ScriptManager.RegisterClientScriptBlock(this as System.Web.UI.Page, this.GetType(), "hideprocess", "HideProcessWindow();", true);
             }
         }
 
@@ -200,9 +200,9 @@ namespace EvlaVia
         {
             try
             {
-                FFid = System.Convert.ToString(Request.QueryString["FFID"]);
-                FName = System.Convert.ToString(Request.QueryString["FILENAME"]);
-                Path = System.Convert.ToString(Request.QueryString["Path"]);
+                FFid = System.Convert.ToString(Request.QueryString["FFID"]) ?? "";
+                FName = System.Convert.ToString(Request.QueryString["FILENAME"]) ?? "";
+                Path = System.Convert.ToString(Request.QueryString["Path"]) ?? "";
                 this.dt = new DataTable();
                 dt.Columns.Add("FILENAME", System.Type.GetType("System.String"));
                 dt.Columns.Add("FILEPATH", System.Type.GetType("System.String"));
