@@ -693,7 +693,7 @@ namespace EvlaVia
 
                 arrParam.Add("HASHCODEB");
                 byte[] hdata = null;
-                string extemp = Path.GetExtension(Path.GetExtension(txtName.Text.Trim()));
+                string extemp = Path.GetExtension(Path.GetExtension(txtName.Text.Trim())).ToUpperInvariant();
                 if (extemp == ".MSG" || extemp == ".EML")
                 {
                     string strEmlTmp = Common.GetMsgId(bcon, extemp); hdata = GalbeRio.ModMain.GetHash(ref strEmlTmp);
@@ -797,7 +797,7 @@ namespace EvlaVia
                     arrValue.Add(ViewState["FILEDESCS"].ToString() + "♠");
                     arrVal.Add(1);
                     dbtypes.Add(SqlDbType.NVarChar);
-                    dbvalsize.Add(txtDesc.Text.Trim().Length + 1);
+                    dbvalsize.Add(ViewState["FILEDESCS"].ToString().Length + 1);
                 }
 
                 arrParam.Add("BASEDATE");
