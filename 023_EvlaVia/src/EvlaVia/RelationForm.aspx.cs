@@ -110,6 +110,11 @@ namespace EvlaVia
                 #region "Page Post Back - New Relation documents"
                 else if (Request[postEventArgumentID].Contains("NewRelation"))
                 {
+                    if(!Common.FileFolderRight(FFID,RIGHT.CREATEVERSION))
+                    {
+                        Common.ShowMessage(Resources.Resource.App_MessageTitle, Resources.messages.A49);
+                        return;
+                    }
 
                     FFNewID = Request[postEventArgumentID].Replace("NewRelation", "");
                     string[] strNewID = FFNewID.Split(',');
