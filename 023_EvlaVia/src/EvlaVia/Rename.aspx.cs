@@ -264,14 +264,24 @@ namespace EvlaVia
                 {
                     ScriptManager.RegisterClientScriptBlock(btnOK, this.GetType(), "", "window.Win_Close()", true);
                 }
-                // The connection is closed only on paths that fall through to here. Early returns
-                // and exceptions skip it.
+                // Paths that fall through to here close the connection. Early returns and
+                // exceptions close it in the finally block below.
                 objSQLDB.closeConnection();
                 objSQLDB.Dispose();
+                objSQLDB = null;
             }
             catch (Exception ex)
             {
                 Common.Error_Display(ex);
+            }
+            finally
+            {
+                if (objSQLDB != null)
+                {
+                    objSQLDB.closeConnection();
+                    objSQLDB.Dispose();
+                    objSQLDB = null;
+                }
             }
         }
 
