@@ -290,9 +290,9 @@ namespace EvlaVia
                             xrHeader1.LocationF = new System.Drawing.PointF(10, 30);
                         }
                         xrHeader1.TextAlignment = DevExpress.XtraPrinting.TextAlignment.MiddleRight;
-                        // This sets the header text position to x = 140 in every case, overriding
-                        // the 10 chosen above for the layout without a logo.
-                        xrHeader1.LocationF = new System.Drawing.PointF(140, 30);
+                        // This keeps the header text x position chosen above: 140 with a logo,
+                        // or 10 for the layout without a logo.
+                        xrHeader1.LocationF = new System.Drawing.PointF(xrHeader1.LocationF.X, 30);
                         ReportHeader.Controls.Add(xrHeader1);
 
 
