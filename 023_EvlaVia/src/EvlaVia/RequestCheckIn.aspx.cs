@@ -26,9 +26,8 @@ namespace EvlaVia {
                     rdPriority.SelectedIndex = 1;
                     dtDueDate.Date = DateTime.Today;
 
-                    // A missing key gives null, not "", so this test passes and ToString on null
-                    // throws into the catch.
-                    if (Request.QueryString["FFID"] != "" && Request.QueryString["FILENAME"] != "") {
+                    // A missing key gives null, not "", so both keys are tested for null and empty.
+                    if (!string.IsNullOrEmpty(Request.QueryString["FFID"]) && !string.IsNullOrEmpty(Request.QueryString["FILENAME"])) {
                         lblDocumentLabel.EncodeHtml = true;
                         lblDocumentLabel.Text = Request.QueryString["FILENAME"].ToString();
                     }
@@ -39,11 +38,14 @@ namespace EvlaVia {
                     arrParam.Add("FILEID");
                     arrValue.Add(Request.QueryString["FFID"]);
                     objDB.OpenConnection();
-                    dt = objDB.storeProcedureDataTable("CHECKED_OUT_BY", arrParam, arrValue, null);
+                    try {
+                        dt = objDB.storeProcedureDataTable("CHECKED_OUT_BY", arrParam, arrValue, null);
+                    } finally {
+                        objDB.closeConnection();
+                    }
                     // An empty result has no row 0, so this throws and the error is shown by the
                     // catch below.
                     ViewState["CheckOutBy"] = dt.Rows[0][0].ToString();
-                    objDB.closeConnection();
                     strCheckOutBy = Convert.ToString(dt.Rows[0][0]);
                     // The stored holder is split at the last backslash. Only the part before it is
                     // shown here, while the part after it becomes MEMBERID. With no backslash,
@@ -121,13 +123,16 @@ namespace EvlaVia {
                     arrValue.Add("C");
                     arrValue.Add(System.DBNull.Value);
                     objDB.OpenConnection();
-                    objDB.storeProcedureNonQuery("TASKMANIPULATION", arrParam, arrValue);
+                    try {
+                        objDB.storeProcedureNonQuery("TASKMANIPULATION", arrParam, arrValue);
+                    } finally {
+                        objDB.closeConnection();
+                    }
 
                     // After the insert, the client cancel handler runs.
                     System.Web.UI.ScriptManager.RegisterClientScriptBlock(this, this.GetType(), "", "javascript:btnCancel_Click();", true);
-                    // The connection is closed only when no exception occurs. An early return
-                    // above happens before it is opened.
-                    objDB.closeConnection();
+                    // The connection is closed right after the insert, whether or not it fails. An
+                    // early return above happens before it is opened.
                 } catch (Exception ex) {
                     Common.Error_Display(ex);
                 }
