@@ -39,8 +39,11 @@ namespace EvlaVia
                 CultureInfo ci = Thread.CurrentThread.CurrentCulture;
                 Response.Write(ci.DisplayName.ToString());
                 Response.Write(ci.NativeName.ToString());
-                ASPxRadioButtonList1.Items[0].Selected = true;
-                tabProperty.ActiveTabPage = tabProperty.TabPages[1];
+                if (!this.IsPostBack)
+                {
+                    ASPxRadioButtonList1.Items[0].Selected = true;
+                    tabProperty.ActiveTabPage = tabProperty.TabPages[1];
+                }
             }
             catch (Exception ex)
             {
@@ -89,7 +92,9 @@ namespace EvlaVia
 
             }
             catch (Exception ex)
-            { }
+            {
+                Common.Error_Display(ex);
+            }
         }
 
 
