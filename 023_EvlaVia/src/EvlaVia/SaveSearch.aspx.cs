@@ -65,13 +65,20 @@ namespace EvlaVia
             {
                 objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
+                try
+                {
                 dsSearchSet = objDB.cmdDataset("SELECT SSNO,SSNAME,CONDFLG,SFNAME,SDESC,SCONT,SVERSION,SPATH,FILECREATED,CHECKEDBY," +
                     "CONVERT(VARCHAR,FROM_DT,101)AS FROM_DT,CONVERT(VARCHAR,[THROUGH_DT],101) AS THROUGH_DT,FILEMODE,DAYS,SIZEMODE,FSIZE,OWNERID,SPROFILE,STEXT,VERSION,SEARCHTEXT,SNOTE,FLAGNAME,SFOLDERFILE,SOWNER,SECURITY,TYPEOFSEARCH,SHOWCRITERIA,SRCH_IN_CURNT_FOLDER, ARCHIVED," +
                     "PS_CRDTCRITERIA,PS_CRDTVALUE,PS_MDDTCRITERIA,PS_MDDTVALUE,PS_TEXTINFILE,PS_DOCID FROM SAVESEARCH WHERE SSNO ='" + SID + "'");
-
-                txtSSName.Text = dsSearchSet.Tables[0].Rows[0]["SSNAME"].ToString();
-                if (dsSearchSet.Tables.Count > 0)
+                }
+                finally
                 {
+                    objDB.closeConnection(); objDB.Dispose();
+                }
+
+                if (dsSearchSet.Tables.Count > 0 && dsSearchSet.Tables[0].Rows.Count > 0)
+                {
+                    txtSSName.Text = dsSearchSet.Tables[0].Rows[0]["SSNAME"].ToString();
                     if (dsSearchSet.Tables[0].Rows[0]["SECURITY"].ToString() == "1")
                     {
                         rdgSavesearch.SelectedIndex = 1;
@@ -329,9 +336,9 @@ namespace EvlaVia
                         ParamPattern.Add(1);
                         TypeArray.Add(SqlDbType.VarChar);
 
+                        objDB.storeProcedureNonQuery("ADDSAVESEARCH", Param, ParamVal);
+                        ScriptManager.RegisterClientScriptBlock(btnOk, this.GetType(), "", "window.parent.UpdatemainSearch('SearchTreeSS')",true);
                     }
-                    objDB.storeProcedureNonQuery("ADDSAVESEARCH", Param, ParamVal);
-                    ScriptManager.RegisterClientScriptBlock(btnOk, this.GetType(), "", "window.parent.UpdatemainSearch('SearchTreeSS')",true);
                 }
                 else if (objDB.cmdExecuteScalar("SELECT SSNAME FROM SAVESEARCH WHERE UPPER(SSNAME)='" + txtSSName.Text.ToString().Trim().ToUpper().Replace("'", "''").ToString() + "' AND SSNO<> '" + SID + "'", false).ToString() == "-1")
                 {
