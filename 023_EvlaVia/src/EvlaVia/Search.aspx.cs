@@ -153,10 +153,17 @@ namespace EvlaVia
             else
             {
                 objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
+                try
+                {
                 objDB.OpenConnection();
                 dsSearchSet = objDB.cmdDataset("SELECT SSNO,SSNAME,CONDFLG,SFNAME,SDESC,SCONT,SVERSION,SPATH,FILECREATED,CHECKEDBY," +
                       "CONVERT(VARCHAR,FROM_DT,101)AS FROM_DT,CONVERT(VARCHAR,[THROUGH_DT],101) AS THROUGH_DT,FILEMODE,DAYS,SIZEMODE,FSIZE,OWNERID,SPROFILE,STEXT,VERSION,SEARCHTEXT,SNOTE,FLAGNAME,SFOLDERFILE,SOWNER,SECURITY,TYPEOFSEARCH,SHOWCRITERIA,SRCH_IN_CURNT_FOLDER,ARCHIVED," +
                       "PS_CRDTCRITERIA,PS_CRDTVALUE,PS_MDDTCRITERIA,PS_MDDTVALUE,PS_TEXTINFILE,PS_DOCID FROM SAVESEARCH WHERE SSNO ='" + SID + "'");               
+                }
+                finally
+                {
+                    objDB.closeConnection(); objDB.Dispose();
+                }
             }
            
             if (dsSearchSet.Tables[0].Rows[0]["TYPEOFSEARCH"].ToString() != "1")
