@@ -65,7 +65,7 @@ namespace EvlaVia
                     // Each item's value is the colour's ARGB integer, and its image is a
                     // secimage.aspx swatch for that value. COLORNO must therefore hold the same
                     // integer for cmbColor.Value to select it.
-                    for (int i = 0; i <= sectionColor.Count - 1 - 1; i++)
+                    for (int i = 0; i <= sectionColor.Count - 1; i++)
                     {
                         cmbColor.Items.Add("", ((System.Drawing.Color)sectionColor[i]).ToArgb(), ("secimage.aspx?clr=" + (((System.Drawing.Color)sectionColor[i]).ToArgb().ToString())));
                     }
