@@ -123,6 +123,7 @@ namespace EvlaVia
             }
             catch (Exception ex)
             {
+                if (objDB != null) objDB.closeConnection();
                 Common.Error_Display(ex);
             }
             finally
@@ -143,9 +144,11 @@ namespace EvlaVia
                 objDB = new clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
 
-                if (objDB.cmdExecuteScalar("SELECT TOKENID FROM SHARELINK WHERE FFID='" + ViewState["FFID"].ToString().Replace("'", "''") + "'").ToString() != "-1")
+                string existingToken = objDB.cmdExecuteScalar("SELECT TOKENID FROM SHARELINK WHERE FFID='" + ViewState["FFID"].ToString().Replace("'", "''") + "'").ToString();
+                if (existingToken != "-1")
                 {
                     ViewState["MODE"] = "E";
+                    ViewState["TOKENID"] = existingToken;
                 }
 
                 if (ViewState["MODE"].ToString() == "E")
@@ -225,6 +228,7 @@ namespace EvlaVia
             }
             catch (Exception ex)
             {
+                if (objDB != null) objDB.closeConnection();
                 Common.Error_Display(ex);
             }
         }
