@@ -260,8 +260,8 @@ namespace EvlaVia
 
 		/// <summary>
 		/// All reports call the same WF_REPORTS procedure with six parameters in the same order;
-		/// only REPORTTYPE and the WFNAME or STEPID filter differ. Any exception yields null, which
-		/// makes the caller fail when it reads Tables[0].
+		/// only REPORTTYPE and the WFNAME or STEPID filter differ. Any exception is passed on to
+		/// the caller.
 		/// </summary>
 		private DataSet GetData()
 		{
@@ -325,12 +325,11 @@ namespace EvlaVia
 						arrvalues.Add(strUserId);
 						arrList.Add("WFNAME");
 						// With no workflow chosen, the combo is set to its first item for display,
-						// but an empty string is sent for this request rather than that item's
-						// name.
+						// and that item's name is sent for this request.
 						if (cmbWorkFlow.SelectedIndex == -1)
 						{
 							cmbWorkFlow.SelectedIndex = 0;
-							arrvalues.Add("");
+							arrvalues.Add(cmbWorkFlow.SelectedItem != null ? cmbWorkFlow.SelectedItem.ToString() : "");
 						}
 						else
 						{
@@ -383,12 +382,12 @@ namespace EvlaVia
 						arrvalues.Add(System.DBNull.Value);
 						arrList.Add("STEPID");
 
-						// With no step focused, the first row is focused, yet an empty string is
-						// sent as STEPID for this request.
+						// With no step focused, the first row is focused and its STEPID is sent
+						// for this request.
 						if (GridLookupStep.GridView.FocusedRowIndex == -1)
 						{
 							GridLookupStep.GridView.FocusedRowIndex = 0;
-							arrvalues.Add("");
+							arrvalues.Add(System.Convert.ToString(GridLookupStep.GridView.GetRowValues(GridLookupStep.GridView.FocusedRowIndex, "STEPID")));
 						}
 						else
 						{
@@ -417,7 +416,7 @@ namespace EvlaVia
 							if (cmbWorkFlow.SelectedIndex == -1)
 							{
 								cmbWorkFlow.SelectedIndex = 0;
-								arrvalues.Add("");
+								arrvalues.Add(cmbWorkFlow.SelectedItem != null ? cmbWorkFlow.SelectedItem.ToString() : "");
 							}
 							else
 							{
@@ -436,7 +435,7 @@ namespace EvlaVia
 			}
 			catch
 			{
-
+				throw;
 			}
 			return null;
 		}
@@ -673,6 +672,8 @@ namespace EvlaVia
         public void exportAndprint(bool exPrint)
         {
             PrintingSystem printing = new PrintingSystem();
+            try
+            {
             printing.PageSettings.PaperKind = DevExpress.Drawing.Printing.DXPaperKind.Letter;
             printing.PageSettings.Landscape = true;
             printing.Document.AutoFitToPagesWidth = 1;
@@ -766,8 +767,12 @@ namespace EvlaVia
             {
                 cmlComposite.PrintDlg();
             }
-            // The printing system is disposed after the document is sent or printed.
-            printing.Dispose();
+            }
+            finally
+            {
+                // The printing system is disposed after the document is sent or printed.
+                printing.Dispose();
+            }
         }
 
         protected void GridLookup_DataBinding(object sender, EventArgs e)
