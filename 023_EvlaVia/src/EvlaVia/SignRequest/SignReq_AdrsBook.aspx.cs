@@ -107,14 +107,17 @@ namespace EvlaVia.SignRequest
 
                 DataSet ds = objRMSSQLDB.storeProcedureDataset("ADDEDIT_EMAILCOLLECTION", arlfields, arlvalues, null
                                                    , null, null, null);
-                objRMSSQLDB.closeConnection();
-                objRMSSQLDB.Dispose();
                 return ds;
             }
             catch (Exception ex)
             {
                 Common.Error_Display(ex);
                 return null;
+            }
+            finally
+            {
+                objRMSSQLDB.closeConnection();
+                objRMSSQLDB.Dispose();
             }
         }
         private void FillGrid()
