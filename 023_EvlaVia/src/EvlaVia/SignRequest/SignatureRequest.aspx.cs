@@ -88,10 +88,10 @@ namespace EvlaVia.SignRequest
             try
             {
                 arrmastercolortable.AddRange(new[] { "#c8ea96", "#b2dffb", "#fcf798", "#ffd5ab", "#ffc7c7", "#9dab86", "#745c97", "#d6aa80", "#64b2cd", "#ff6464", "#7df49c", "#51eaea", "#f6da63", "#35d0ba", "#ed9a73", "#ce84e1", "#6389df", "#ffba5a", "#42e6a4", "#02a8a8" });
-                objDB = new clsSQLDBOperation(Common.GetConnStr());
-                objDB.OpenConnection();
                 if (!IsPostBack)
                 {
+                    objDB = new clsSQLDBOperation(Common.GetConnStr());
+                    objDB.OpenConnection();
                     string tokenids = "";
                     string share_fileids="";
                     string displaymode="";
@@ -188,7 +188,8 @@ namespace EvlaVia.SignRequest
                         }
 
                         txtMessage.Value = infoparams[2].ToString().Replace("<br/>", "\r\n").Replace("\\n", "\r\n");
-                        hdnTokenIDs.Set("USERID", infoparams[4]);
+                        if (!hdnTokenIDs.Contains("USERID"))
+                        { hdnTokenIDs.Set("USERID", infoparams[4]); }
                     }
                     string[] arr_fileids = share_fileids.Split(',');
 
@@ -910,6 +911,13 @@ namespace EvlaVia.SignRequest
             {
                 Common.Error_Display(ex);
             }
+            finally
+            {
+                if (objDB != null && objDB.blnConOpen == true)
+                {
+                    objDB.closeConnection();
+                }
+            }
         }
 
         #region Add Document
@@ -921,13 +929,15 @@ namespace EvlaVia.SignRequest
                 Boolean IsSignReq = false;
                 Boolean isDeleteFile = false;
                 Boolean file_format = false;
+                string limitMsg = "";
                 objDB = new clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
                 foreach (string ID in FileIDs)
                 {
                     if (dtFile.Rows.Count >= 15)
                     {
-                        return Resources.messages.A478;
+                        limitMsg = Resources.messages.A478;
+                        break;
                     }
                     if (!IsFileExists(dtFile, ID))
                     {
@@ -996,6 +1006,8 @@ namespace EvlaVia.SignRequest
                 Session["DTFILES_" + sharetoken] = dtFile;
 
                 RefreshFiledata(dtFile);
+                if (limitMsg != "")
+                { return limitMsg; }
                 if (IsSignReq)
                 {
                     string retval = Resources.messages.A482;
@@ -1017,6 +1029,8 @@ namespace EvlaVia.SignRequest
             }
             catch (Exception)
             {
+                if (objDB != null && objDB.blnConOpen == true)
+                { objDB.closeConnection(); }
                 return "FAILURE";
             }
         }
@@ -1351,7 +1365,7 @@ namespace EvlaVia.SignRequest
         {
             try
             {
-                for (int i = 0; i < dtDoc.Rows.Count; i++)
+                for (int i = dtDoc.Rows.Count - 1; i >= 0; i--)
                 {
                     if (dtDoc.Rows[i]["ATTACHMENTID"].ToString() == FileID)
                     {
