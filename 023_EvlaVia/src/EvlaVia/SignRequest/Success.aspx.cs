@@ -22,7 +22,7 @@ namespace EvlaVia.SignRequest
             {
                 if (!IsPostBack)
                 {
-                    String sender_name = Request["nextrecp"].Trim();
+                    String sender_name = (Request["nextrecp"] ?? "-1").Trim();
                     SetLicenseDetails();
 
                     String tokenid;
@@ -72,7 +72,7 @@ namespace EvlaVia.SignRequest
                     }
                     else
                     {
-                        subtokenid = Request["subtokenid"].Trim();
+                        subtokenid = Request["subtokenid"] == null ? "-1" : Request["subtokenid"].Trim();
                     }
 
                     if (sender_name == "cancel")
@@ -261,6 +261,8 @@ namespace EvlaVia.SignRequest
 
                 clsSQLDBOperation operation = new clsSQLDBOperation(Common.GetConnStr());
                 operation.OpenConnection();
+                try
+                {
                 String tokenid = Request["tokenid"].Trim();
                 String subtokenid;
                 if (Request["subtokenid"] == null)
@@ -333,8 +335,6 @@ namespace EvlaVia.SignRequest
 
                     operation.storeProcedureNonQuery("SIGNREQUEST_ADDEVENTLOG", paramname, paramvalue, paramstatus, ref paramreturn, paramtype, paramsize);
                 }
-                operation.closeConnection();
-                operation.Dispose();
                 if (!blnsingledownload)
                 {
                     e.Result = ZipAllFiles(dt1, tokenid, subtokenid, blncreatereport);
@@ -342,6 +342,12 @@ namespace EvlaVia.SignRequest
                 else
                 {
                     e.Result = DownloadSingleFile(dt1);
+                }
+                }
+                finally
+                {
+                    operation.closeConnection();
+                    operation.Dispose();
                 }
             }
             catch (Exception ex)
@@ -434,7 +440,7 @@ namespace EvlaVia.SignRequest
             SignCertificatereport.XrTableCellUser.DataBindings.Add("Text", null, "Table3.RECIPIENTNAME");
             SignCertificatereport.XrTableCellIPAddress.DataBindings.Add("Text", null, "Table3.IPADRESS");
             SignCertificatereport.XrTableCellDevice.DataBindings.Add("Text", null, "Table3.DEVICE");
-            string filePath = Server.MapPath("Temp/").Replace("SignRequest\\", "") + tempguid + "SignatureCertificate_" + tokenid + ".pdf";
+            string filePath = Server.MapPath("Temp/").Replace("SignRequest\\", "") + tempguid + "SignatureCertificate_" + Path.GetFileName(tokenid.Replace("\\", "/")) + ".pdf";
             SignCertificatereport.ExportToPdf(filePath);
             DBOperation.closeConnection();
             DBOperation.Dispose();
@@ -500,7 +506,9 @@ namespace EvlaVia.SignRequest
                 Final_Zip_Path = Resources.Resource.App_Download + "_" + DateTime.Today.ToShortDateString().Replace("/", "_");
                 String TempDirectory = Guid.NewGuid().ToString() + '/';
                 Directory.CreateDirectory(Server.MapPath("Temp/").Replace("SignRequest\\", "") + TempDirectory);
-                string outputZipFile = Server.MapPath("Temp/").Replace("SignRequest\\", "") + Final_Zip_Path + ".zip";
+                String ZipDirectory = Guid.NewGuid().ToString() + '/';
+                Directory.CreateDirectory(Server.MapPath("Temp/").Replace("SignRequest\\", "") + ZipDirectory);
+                string outputZipFile = Server.MapPath("Temp/").Replace("SignRequest\\", "") + ZipDirectory + Final_Zip_Path + ".zip";
                 List<object> filePathsArray = new List<object>();
                 foreach (DataRow dtRow in dt1.Rows)
                 {
