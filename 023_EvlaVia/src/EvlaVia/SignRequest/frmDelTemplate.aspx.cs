@@ -24,6 +24,8 @@ namespace EvlaVia.SignRequest
                 {
                     clsSQLDBOperation objDbOp = new clsSQLDBOperation(Common.GetConnStr());
                     objDbOp.OpenConnection();
+                    try
+                    {
                     DataTable dtFolder = new DataTable();
                     string securityId = Request["userid"].ToString();
                     //TEMPLATEID	TEMPLATENAME
@@ -36,8 +38,12 @@ namespace EvlaVia.SignRequest
                     cmbTemplate.TextField = "TEMPLATENAME";
                     cmbTemplate.ValueField = "TEMPLATEID";
                     cmbTemplate.DataBind();
+                    }
+                    finally
+                    {
                     objDbOp.closeConnection();
                     objDbOp.Dispose();
+                    }
                 }
             }
             catch (Exception ex)
