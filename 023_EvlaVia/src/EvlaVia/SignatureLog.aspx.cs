@@ -197,7 +197,7 @@ namespace EvlaVia
                 // reset to today, and no query is run.
                 if ((chkDate.Checked == true) && (dtFromDate.Date > dtToDate.Date))
                 {
-                    ClientScript.RegisterStartupScript(typeof(string), "Melranex", string.Format("alert('{0}');", Common.GetMessage("A201")), true);
+                    ScriptManager.RegisterStartupScript(this, typeof(string), "Melranex", string.Format("alert('{0}');", Common.GetMessage("A201")), true);
                     dtFromDate.Date = System.DateTime.Today.Date;
                     dtToDate.Date = System.DateTime.Today.Date;
                     return;
@@ -281,7 +281,7 @@ namespace EvlaVia
                 // The date filter is added only when the date checkbox is ticked; otherwise
                 // signatures from all dates are returned.
                 if (chkDate.Checked == true)
-                    query += " AND (S.SIGN_TIME BETWEEN '" + dtFromDate.Date.ToString("MM/dd/yyyy") + "' AND '" + dtToDate.Date.ToString("MM/dd/yyyy") + " 23:59:59')";// for showing auditdetails up to to date of that particular date
+                    query += " AND (S.SIGN_TIME BETWEEN '" + dtFromDate.Date.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) + "' AND '" + dtToDate.Date.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) + "T23:59:59')";// for showing auditdetails up to to date of that particular date
                 query += " ORDER BY S.SIGN_TIME DESC";
 
 
