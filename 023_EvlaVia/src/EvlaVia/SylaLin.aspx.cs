@@ -431,6 +431,7 @@ namespace EvlaVia
                 {
                     return "FAIL";
                 }
+                string scanFilePath = FilePath;
                 if (cmbFormt.Value.ToString().ToUpper() == "PDF")
                 {
                     FilePath = converTiftoPdf(FilePath);
@@ -818,6 +819,10 @@ namespace EvlaVia
                 {
                     File.Delete(FilePath);
                 }
+                if (scanFilePath != FilePath && File.Exists(scanFilePath))
+                {
+                    File.Delete(scanFilePath);
+                }
                 return "SUCCESS";
             }
             catch (Exception ex)
@@ -849,8 +854,9 @@ namespace EvlaVia
                 }
                 return "";
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                Common.WriteLog(ex.ToString());
                 return "";
             }
         }
