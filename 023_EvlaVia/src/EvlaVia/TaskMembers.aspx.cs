@@ -70,8 +70,14 @@ namespace EvlaVia
 
                 clsSQLDBOperation OpClass = new clsSQLDBOperation(Common.GetConnStr());
                 OpClass.OpenConnection();
-                OpClass.storeProcedureDataset("GETALLUSERS", ref DSTask, UsrParam, UsrValue, "ALL USERS", null);
-                OpClass.closeConnection();
+                try
+                {
+                    OpClass.storeProcedureDataset("GETALLUSERS", ref DSTask, UsrParam, UsrValue, "ALL USERS", null);
+                }
+                finally
+                {
+                    OpClass.closeConnection();
+                }
                 LstUsers.DataTextField = "USERNAME";
                 LstUsers.DataValueField = "USERID";
                 LstUsers.DataSource = DSTask.Tables["ALL USERS"];
@@ -95,8 +101,14 @@ namespace EvlaVia
 
                 clsSQLDBOperation OpClass = new clsSQLDBOperation(Common.GetConnStr());
                 OpClass.OpenConnection();
-                OpClass.storeProcedureDataset("GETTASKMEMBER", ref DSTask, TaskParam, TaskValue, "MEMBER USERS", null);
-                OpClass.closeConnection();
+                try
+                {
+                    OpClass.storeProcedureDataset("GETTASKMEMBER", ref DSTask, TaskParam, TaskValue, "MEMBER USERS", null);
+                }
+                finally
+                {
+                    OpClass.closeConnection();
+                }
                 LstSelectedUsers.DataTextField = "MEMBERNAME";
                 LstSelectedUsers.DataValueField = "USERID";
                 LstSelectedUsers.DataSource = DSTask.Tables["MEMBER USERS"];
@@ -183,8 +195,14 @@ namespace EvlaVia
                 }
                 clsSQLDBOperation OpClass = new clsSQLDBOperation(Common.GetConnStr());
                 OpClass.OpenConnection();
-                OpClass.storeProcedureNonQuery("ADDTASKMEMBER", TaskParam, TaskValue);
-                OpClass.closeConnection();
+                try
+                {
+                    OpClass.storeProcedureNonQuery("ADDTASKMEMBER", TaskParam, TaskValue);
+                }
+                finally
+                {
+                    OpClass.closeConnection();
+                }
 
 
                 ScriptManager.RegisterStartupScript(this.Page, this.Page.GetType(), "", "parent.UpdateMembers();", true);
