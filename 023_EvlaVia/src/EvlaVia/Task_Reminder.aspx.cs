@@ -30,10 +30,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
                 DateTime dt = DateTime.Today;
                 if (!IsPostBack)
                 {
@@ -48,6 +45,7 @@ namespace EvlaVia
                     memoReminder.Text = Request["TASKTITLE"].Trim();
                     hdnTaskID.Value = Request["TASKID"].Trim();
                     hdnMemberid.Value = Request["MEMBERID"].Trim();
+                    objDB.closeConnection();
                 }
                 if (Request["DUEDATE"] == null)
                 {
@@ -79,7 +77,7 @@ namespace EvlaVia
                 arlNames.Add("TASKTYPE");
                 arlNames.Add("TASKID");
                 arlNames.Add("STATUS");
-                if (hdnTaskID.Value.Substring(0, 2) == "TR")
+                if (strTaskId.Substring(0, 2) == "TR")
                 {
                     arlValues.Add("TASK OUT");
                 }
@@ -98,7 +96,7 @@ namespace EvlaVia
                 arlValues.Add("PERSONAL");
                 if (strTaskId.Substring(0, 2) == "TR")
                 {
-                    arlValues.Add(strTaskId.Replace("TR", "TS"));
+                    arlValues.Add(strTaskId.Replace("TR", "RS"));
                 }
                 else
                 {
@@ -114,7 +112,7 @@ namespace EvlaVia
                     {
                         CreateNotification(strTaskId, hdnMemberid.Value, sQry, Resources.Resource.TaskEvent_MarkDoneBy + clsAppSetting.ApplicationSetting.UserName, JalraVex.SYSTEMNOFICATIONTYPE.NEWEVENT);
                     }
-                    _ = SendTaskEmailAlert(strTaskId, (string)(objDB.cmdExecuteScalar($"SELECT OWNERID , USERID FROM TASKROUTING WHERE TASKID='{SqlEscape(strTaskId)}'", false)), sQry, TaskType.ChangeStatus, Resources.Resource.clsTask_Status_Done);
+                    _ = SendTaskEmailAlert(strTaskId, (string)(objDB.cmdExecuteScalar($"SELECT OWNERID + ',' + USERID FROM TASKROUTING WHERE TASKID='{SqlEscape(strTaskId)}'", false)), sQry, TaskType.ChangeStatus, Resources.Resource.clsTask_Status_Done);
                 }
                 else
                 {
@@ -355,7 +353,7 @@ namespace EvlaVia
                 arlValue = new ArrayList();
                 if (EventType == SystemTaskEvent.unFileTask && OldStatus == "C")
                 {
-                    strNote = Resources.Resource.TaskEvent_MarkDoneBy + " " + clsAppSetting.ApplicationSetting.UserName;
+                    string strDoneNote = Resources.Resource.TaskEvent_MarkDoneBy + " " + clsAppSetting.ApplicationSetting.UserName;
                     arlNames.Clear();
                     arlNames.Add("TASKID");
                     arlNames.Add("NOTE");
@@ -363,7 +361,7 @@ namespace EvlaVia
                     arlNames.Add("USERID");
                     arlValue.Clear();
                     arlValue.Add(TaskId);
-                    arlValue.Add(strNote);
+                    arlValue.Add(strDoneNote);
                     arlValue.Add("S");
                     arlValue.Add(DBNull.Value);
                     objDB.storeProcedureNonQuery("ADDTASKNOTE", arlNames, arlValue);
