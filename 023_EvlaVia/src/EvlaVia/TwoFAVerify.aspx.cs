@@ -32,6 +32,8 @@ namespace EvlaVia
                     }
                     objDB = new clsSQLDBOperation(Common.GetConnStr());
                     objDB.OpenConnection();
+                    try
+                    {
                     string remember = objDB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='2FA_REMEMBER'").ToString();
                     if (remember == "-1")
                     {
@@ -70,8 +72,12 @@ namespace EvlaVia
 						Session["TFAVERIFYCOUNT"] = 0;
 					}
 					ViewState["TWOFA"] = Session["LOGINUID"].ToString();
+					}
+					finally
+					{
 					objDB.closeConnection();
 					objDB.Dispose();
+					}
 				}
 				else
 				{
@@ -79,14 +85,20 @@ namespace EvlaVia
 					{
 						objDB = new clsSQLDBOperation(Common.GetConnStr());
 						objDB.OpenConnection();
+						try
+						{
 						string twofaemail = objDB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='2FA_EMAIL'").ToString();
 						if (twofaemail == "TRUE")
 						{
 							// TWO-FA EMAIL SENDING code 
 							TwoFA.SendCodeByEmail(ModMain.DecryptStringWeb(Session["LOGINUID"].ToString(), ""));
 						}
+						}
+						finally
+						{
 						objDB.closeConnection();
 						objDB.Dispose();
+						}
 					}
 					else if (Request[postEventArgumentID].Contains("VerifyCode"))
 					{
