@@ -305,11 +305,11 @@ namespace EvlaVia
                     string foldername = DVRootNodeName;
                   
                     // Strips the root folder from the shown path. For example, with root "Docs",
-                    // "Docs\A\b.pdf" becomes "A\b.pdf". Replace removes every occurrence of
-                    // "Docs\", not just the leading one.
+                    // "Docs\A\b.pdf" becomes "A\b.pdf". Only the leading occurrence of
+                    // "Docs\" is removed.
                     if (Filename.StartsWith(foldername + "\\") ) 
                     {
-                        Filename = Filename.Replace(foldername + "\\", "");
+                        Filename = Filename.Substring(foldername.Length + 1);
                     }
                     ClsCheckInOut objEDOModule = new ClsCheckInOut();
                     try
