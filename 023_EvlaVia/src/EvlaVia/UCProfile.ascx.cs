@@ -99,7 +99,7 @@ namespace EvlaVia
                                                     }
                                                     else if (dt.Columns[0].DataType == Type.GetType("System.DateTime"))
                                                     {
-                                                        cond = colname + "= #" + propRow[0]["PROPERTYVALUE"].ToString() + "#";
+                                                        cond = colname + "= #" + Convert.ToDateTime(propRow[0]["PROPERTYVALUE"]).ToString(System.Globalization.CultureInfo.InvariantCulture) + "#";
                                                     }
                                                     else
                                                     {
@@ -173,7 +173,7 @@ namespace EvlaVia
                                                 }
                                                 else if (dt.Columns[i].DataType == Type.GetType("System.DateTime"))
                                                 {
-                                                    cond = colname + "= #" + propRow[0]["PROPERTYVALUE"].ToString() + "#";
+                                                    cond = colname + "= #" + Convert.ToDateTime(propRow[0]["PROPERTYVALUE"]).ToString(System.Globalization.CultureInfo.InvariantCulture) + "#";
                                                 }
                                                 else
                                                 {
@@ -200,7 +200,7 @@ namespace EvlaVia
                                                 }
                                             }
 
-                                            if ((STRPROPID != ssarr[0].ToString()))
+                                            if ((STRPROPID != ssarr[i].ToString()))
                                             {
                                                 FillDependProVal_LIVE(ssarr[i].ToString(), propRow[0]["PROPERTYVALUE"].ToString(), ref arrpropfilled_live, ref dtExt_prop, ref dtProp);
                                             }
@@ -250,19 +250,19 @@ namespace EvlaVia
                                     var typ = propvaldt[0]["DATATYPE"].ToString();
                                     if (typ.ToUpper(cl) == "USERGROUP")
                                     {
-                                        objDb = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
-                                        proval_1 = objDb.cmdExecuteScalar("SELECT USERID FROM USERMASTER WHERE FULLNAME='" + (proval ?? "").Replace("'", "''") + "'", false).ToString();
+                                        DBOperation.clsSQLDBOperation objDbLkp = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
+                                        proval_1 = objDbLkp.cmdExecuteScalar("SELECT USERID FROM USERMASTER WHERE FULLNAME='" + (proval ?? "").Replace("'", "''") + "'", false).ToString();
                                         if (proval_1 == "-1" || proval_1 == "")
-                                            proval_1 = objDb.cmdExecuteScalar("SELECT GROUPID FROM GROUPMASTER WHERE GROUPNAME='" + (proval ?? "").Replace("'", "''") + "'", false).ToString();
-                                        objDb.closeConnection();
-                                        objDb.Dispose();
+                                            proval_1 = objDbLkp.cmdExecuteScalar("SELECT GROUPID FROM GROUPMASTER WHERE GROUPNAME='" + (proval ?? "").Replace("'", "''") + "'", false).ToString();
+                                        objDbLkp.closeConnection();
+                                        objDbLkp.Dispose();
                                     }
                                     else if (typ.ToUpper(cl) == "STATIC")
                                     {
-                                        objDb = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
-                                        proval_1 = objDb.cmdExecuteScalar("SELECT propertyvalue FROM PROPERTYVALUE WHERE PID='" + (proval ?? "").Replace("'", "''") + "'", false).ToString();
-                                        objDb.closeConnection();
-                                        objDb.Dispose();
+                                        DBOperation.clsSQLDBOperation objDbLkp = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
+                                        proval_1 = objDbLkp.cmdExecuteScalar("SELECT propertyvalue FROM PROPERTYVALUE WHERE PID='" + (proval ?? "").Replace("'", "''") + "'", false).ToString();
+                                        objDbLkp.closeConnection();
+                                        objDbLkp.Dispose();
                                     }
                                 }
                                 query = query.Replace("{" + iss + "}", proval_1.Replace("'", "''"));
