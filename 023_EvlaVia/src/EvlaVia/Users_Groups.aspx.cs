@@ -576,13 +576,17 @@ namespace EvlaVia
                                     // logout your self is not allowed.
                                     ScriptManager.RegisterClientScriptBlock(this.Page, this.Page.GetType(), "",
                                         "alert('" + Resources.messages.GU31.ToString() + "');", true);
+                                    DB.closeConnection();
+                                    DB.Dispose();
                                     return;
                                 }
-                                if (dt.Rows[0]["LOGINFROM"].ToString() == "1" && Convert.ToBoolean(dt.Rows[0]["LOGIN"]))
+                                if (dt.Rows.Count > 0 && dt.Rows[0]["LOGINFROM"].ToString() == "1" && Convert.ToBoolean(dt.Rows[0]["LOGIN"]))
                                 {
                                     // desktop users cannot be logged off.
                                     ScriptManager.RegisterClientScriptBlock(this.Page, this.Page.GetType(), "",
                                         "alert('" + Resources.messages.GU31.ToString() + "');", true);
+                                    DB.closeConnection();
+                                    DB.Dispose();
                                     return;
                                 }
                                 string sql = $@"DECLARE @SQL VARCHAR(8000) 
@@ -599,6 +603,8 @@ namespace EvlaVia
                                     sql = "UPDATE EXTERNALUSER SET LOGIN='0' WHERE USERID='" + userid.Replace("'", "''") + "'";
                                     DB.cmdExecuteNonQuery(sql);
                                 }
+                                DB.closeConnection();
+                                DB.Dispose();
                                 this.ConnectedUser();
                             }
                         }
@@ -640,8 +646,10 @@ namespace EvlaVia
                         try
                         {
                             DB = new clsSQLDBOperation(Common.GetConnStr());
-                            string sql = "DELETE FROM USERLOGMASTER WHERE  TIME <'" + dateeditlog.Date.ToString() + "'";
+                            string sql = "DELETE FROM USERLOGMASTER WHERE  TIME <'" + dateeditlog.Date.ToString("yyyy-MM-ddTHH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) + "'";
                             DB.cmdExecuteNonQuery(sql);
+                            DB.closeConnection();
+                            DB.Dispose();
                             this.Connectionlog();
                         }
                         catch (Exception ex)
@@ -1023,6 +1031,8 @@ namespace EvlaVia
                 dsRefresh = (DataSet)this.ViewState["dsConnUser"];
                 this.DB = new clsSQLDBOperation(Common.GetConnStr());
                 dsRefresh = this.DB.cmdDataset("CONNECTEDUSERS");
+                this.DB.closeConnection();
+                this.DB.Dispose();
                 this.gvConnectedUser.DataSource = dsRefresh.Tables["Table"];
                 this.gvConnectedUser.DataBind();
                 this.gvConnectedUser.Columns["USERNAME"].Caption = Resources.Resource.ConUser_Name;
@@ -1064,6 +1074,8 @@ namespace EvlaVia
                 System.Collections.ArrayList paramValue = new System.Collections.ArrayList();
                 DB = new clsSQLDBOperation(Common.GetConnStr());
                 result = DB.storeProcedureDataTable("GETUSERLOGMASTER", paramField, paramValue);
+                DB.closeConnection();
+                DB.Dispose();
 
                 this.gvConnectionLog.DataSource = result;
                 this.ViewState["GridData"] = this.gvConnectionLog.DataSource;
@@ -1108,6 +1120,8 @@ namespace EvlaVia
                 }
 
                 System.Data.DataTable TwoFAsettings = this.DB.cmdDataTable("SELECT TAGVAL , TAGNAME FROM SERVERSETTINGS WHERE TAGNAME='2FA_ENABLE' OR TAGNAME= '2FA_EMAIL' OR TAGNAME='2FA_MOBILE' OR TAGNAME='2FA_REMEMBER' ORDER BY TAGNAME");
+                this.DB.closeConnection();
+                this.DB.Dispose();
 
                 if (TwoFAsettings.Rows.Count > 0)
                 {
