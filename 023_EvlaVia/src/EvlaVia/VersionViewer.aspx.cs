@@ -202,6 +202,8 @@ namespace EvlaVia
 
             try
             {
+                Common.CheckUserLogin(false);
+
                 if (status == "CREATE")
                 {
                     objDB = new clsSQLDBOperation(Common.GetConnStr());
