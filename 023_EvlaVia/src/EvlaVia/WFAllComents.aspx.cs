@@ -45,10 +45,11 @@ namespace EvlaVia
 
         private void FillComments(int WFInstanceID)
         {
+            clsSQLDBOperation objdb = null;
             try
             {
                 gvComments.ControlStyle.BackColor = System.Drawing.Color.White;
-                clsSQLDBOperation objdb = new clsSQLDBOperation(Common.GetConnStr());
+                objdb = new clsSQLDBOperation(Common.GetConnStr());
                 objdb.OpenConnection();
                 DataTable dt = new DataTable();
                 ArrayList paramList = new ArrayList();
@@ -64,9 +65,9 @@ namespace EvlaVia
                 dt.AcceptChanges();
                 gvComments.DataSource = dt;
                 gvComments.DataBind();
-                objdb.closeConnection();
             }
             catch (Exception Err) { Common.Error_Display(Err); }
+            finally { if (objdb != null) objdb.closeConnection(); }
         } 
         #endregion
 
