@@ -52,17 +52,17 @@ namespace EvlaVia
 
         private void Commit(int WFInstanceID)
         {
+            JalraVex.MelranexWorkflow.WFUserActions objWFUserActions = null;
+            JalraVex.MelranexWorkflow.WFInstance objWFInstance = null;
+            JalraVex.MelranexWorkflow.WFinstanceDetails objWFInstanceDetails = null;
             try
             {
-                JalraVex.MelranexWorkflow.WFUserActions objWFUserActions = new JalraVex.MelranexWorkflow.WFUserActions();
-                JalraVex.MelranexWorkflow.WFInstance objWFInstance = new JalraVex.MelranexWorkflow.WFInstance(WFInstanceID);
-                JalraVex.MelranexWorkflow.WFinstanceDetails objWFInstanceDetails = new JalraVex.MelranexWorkflow.WFinstanceDetails();
+                objWFUserActions = new JalraVex.MelranexWorkflow.WFUserActions();
+                objWFInstance = new JalraVex.MelranexWorkflow.WFInstance(WFInstanceID);
+                objWFInstanceDetails = new JalraVex.MelranexWorkflow.WFinstanceDetails();
 
                 objWFInstanceDetails = objWFInstance.InstanceDetails.Find(delegate (WFinstanceDetails m) { return m.ProcessID == objWFInstance.ProcessID; });
                 bool value = objWFUserActions.DelegateTaskTo(objWFInstanceDetails.ProcessID, clsAppSetting.ApplicationSetting.UserID, drpUser.Value.ToString());
-                objWFUserActions.Dispose();
-                objWFInstance.Dispose();
-                objWFInstanceDetails.Dispose();
                 if (value == true)
                 {
                     System.Web.UI.ScriptManager.RegisterClientScriptBlock(this, this.GetType(), "alert", "HideProcessWindow(); RefreshWFList();", true);
@@ -71,6 +71,12 @@ namespace EvlaVia
             catch (Exception Err)
             {
                 Common.Error_Display(Err);
+            }
+            finally
+            {
+                if (objWFUserActions != null) objWFUserActions.Dispose();
+                if (objWFInstance != null) objWFInstance.Dispose();
+                if (objWFInstanceDetails != null) objWFInstanceDetails.Dispose();
             }
         }
         private void FillDelegateUser()
