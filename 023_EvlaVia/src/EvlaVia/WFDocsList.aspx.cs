@@ -114,6 +114,7 @@ namespace EvlaVia
         }
         private void FillStepTransitionHistory(int InstanceID)
         {
+            DBOperation.clsSQLDBOperation objDB = null;
             try
             {
                 DocsAttachement.UserID = clsAppSetting.ApplicationSetting.UserID;
@@ -272,6 +273,7 @@ namespace EvlaVia
             }
             catch (Exception Ex)
             {
+                if (objDB != null) objDB.closeConnection();
                 Common.Error_Display(Ex);
             }
         }
