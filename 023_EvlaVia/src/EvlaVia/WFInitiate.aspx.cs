@@ -389,8 +389,9 @@ namespace EvlaVia
                     ViewState["OBJWF"] = (string)objWF.WFID;
                     objDB.closeConnection();
                     objDB.Dispose();
+                    objDB = null;
 
-                    string wfname = string.Format(@"window.parent._GeneralWindowNoRefresh.SetHeaderText('" + Resources.Resource.WFInitateTitle + "');", objWF.WFName);
+                    string wfname = string.Format(@"window.parent._GeneralWindowNoRefresh.SetHeaderText('" + Resources.Resource.WFInitateTitle + "');", System.Web.HttpUtility.JavaScriptStringEncode(objWF.WFName));
                     System.Web.UI.ScriptManager.RegisterClientScriptBlock(this, this.GetType(), "alert", wfname, true);
                 }
                 else if (Request[postEventArgumentID].Contains("AddDocs"))
@@ -503,6 +504,7 @@ namespace EvlaVia
             }
             catch (Exception ex)
             {
+                if (objDB != null) { objDB.closeConnection(); objDB.Dispose(); objDB = null; }
                 Common.Error_Display(ex);
             }
         }
@@ -688,6 +690,7 @@ namespace EvlaVia
                     if (dtDoc.Rows[i]["ATTACHMENTID"].ToString() == FileID)
                     {
                         dtDoc.Rows.RemoveAt(i);
+                        i--;
                     }
                 }
                 ViewState["dtUser"] = (DataTable)dtDoc;
@@ -756,6 +759,7 @@ namespace EvlaVia
             }
             objDB.closeConnection();
             objDB.Dispose();
+            objDB = null;
             if (IsWFRunning)
             {
                 Common.ShowMessage(Resources.Resource.App_MessageTitle, Resources.messages.W18);
@@ -801,6 +805,8 @@ namespace EvlaVia
                     Result = objProc.InitiateWorkflow();
                     objDB = new clsSQLDBOperation(Common.GetConnStr());
                     objDB.OpenConnection();
+                    try
+                    {
                     objDB.cmdExecuteNonQuery("UPDATE WFINSTANCEMASTER SET PRIORITY='" + chkPriority.Checked.ToString() + "' WHERE INSTANCEID=" + objProc.InstanceID.ToString());
                     if (Convert.ToDateTime(dtDueDate.Value).ToShortDateString() != lblDueDt.Text)
                     {
@@ -809,9 +815,14 @@ namespace EvlaVia
                         objProcDetails.UpdateDueDate(iProcessid.ToString(), Convert.ToDateTime(dtDueDate.Value));
                         objProcDetails.Dispose();
                     }
-                    objDB.closeConnection();
-                    objDB.Dispose();
-                    objProc.Dispose();
+                    }
+                    finally
+                    {
+                        objDB.closeConnection();
+                        objDB.Dispose();
+                        objDB = null;
+                        objProc.Dispose();
+                    }
                 }
                 else
                 {
@@ -823,7 +834,7 @@ namespace EvlaVia
                         objProc.WFID = (string)ViewState["OBJWF"];
                         objProc.DocIDs = SelectedDoc;
 
-                        objProc.DocNames_Log = DocsAttachement.GetItemNameList;
+                        objProc.DocNames_Log = DocsAttachement.GetItemNameList.Split(new string[] { "♠" }, StringSplitOptions.None)[Array.IndexOf(DocsAttachement.GetItemList.ToString().Split(new string[] { "," }, StringSplitOptions.None), SelectedDoc)];
                         objProc.Managers = UserAttachement.GetItemList;
                         objProc.Watchers = WatcherAttachement.GetItemList;
                         objProc.Participants = StepParti.GetItemList;
@@ -857,6 +868,8 @@ namespace EvlaVia
 
                         objDB = new clsSQLDBOperation(Common.GetConnStr());
                         objDB.OpenConnection();
+                        try
+                        {
                         objDB.cmdExecuteNonQuery("UPDATE WFINSTANCEMASTER SET PRIORITY='" + chkPriority.Checked.ToString() + "' WHERE INSTANCEID=" + objProc.InstanceID.ToString());
                         if (Convert.ToDateTime(dtDueDate.Value).ToShortDateString() != lblDueDt.Text)
                         {
@@ -865,9 +878,14 @@ namespace EvlaVia
                             objProcDetails.UpdateDueDate(iProcessid.ToString(), Convert.ToDateTime(dtDueDate.Value));
                             objProcDetails.Dispose();
                         }
-                        objDB.closeConnection();
-                        objDB.Dispose();
-                        objProc.Dispose();
+                        }
+                        finally
+                        {
+                            objDB.closeConnection();
+                            objDB.Dispose();
+                            objDB = null;
+                            objProc.Dispose();
+                        }
                     }
                 }
                 if (Result)
