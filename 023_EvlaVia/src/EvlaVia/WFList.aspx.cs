@@ -175,6 +175,8 @@ namespace EvlaVia
                 {
                     objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                     objDB.OpenConnection();
+                    try
+                    {
                     ArrayList _array = null;
                     ArrayList _arraydata = null;                   
                     _array = new ArrayList();
@@ -192,7 +194,11 @@ namespace EvlaVia
                     // The grid is refilled before the panel update, so the new copy shows up and
                     // the first row is selected again.
                     FillGrid();
-                    objDB.closeConnection();
+                    }
+                    finally
+                    {
+                        objDB.closeConnection();
+                    }
                     upWorkflow.Update();
 
                 }
@@ -201,9 +207,19 @@ namespace EvlaVia
                     List<object> WfID = GrdMain.GetSelectedFieldValues(new string[] { "WFID" });
 
                     JalraVex.MelranexWorkflow.Workflow dvwf = new JalraVex.MelranexWorkflow.Workflow(WfID[0].ToString());
-                    // Deletion goes through SaveWorkflow in Delete mode on a Workflow loaded by
-                    // its ID.
-                    dvwf.SaveWorkflow(SaveMode.Delete, ref dvwf);
+                    try
+                    {
+                        // Deletion goes through SaveWorkflow in Delete mode on a Workflow loaded by
+                        // its ID.
+                        dvwf.SaveWorkflow(SaveMode.Delete, ref dvwf);
+                    }
+                    finally
+                    {
+                        if (dvwf != null)
+                        {
+                            dvwf.Dispose();
+                        }
+                    }
                     FillGrid();
                     upWorkflow.Update();
                 }
