@@ -119,11 +119,12 @@ namespace EvlaVia
                     AttachToAfter.ShowOnlyInitiator = false;
                     glkpAutoTransTo.GridView.Width = 250;
                     glkpAutoTransElse.GridView.Width = 250;
-                    // This connection is opened only so the indexes can be loaded. Edit mode
-                    // replaces it a few lines down, and the new-step path never closes this one.
+                    // This connection is opened only so the indexes can be loaded, and it is
+                    // closed right after. Edit mode opens its own a few lines down.
                     objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                     objDB.OpenConnection();
                     FillIndexes();
+                    objDB.closeConnection();
                     string title = "";
 
                     //Create or Edit Mode
@@ -482,8 +483,7 @@ namespace EvlaVia
                         txtReminderMessage.ClientEnabled = chkEnableNotification.Checked;
                         #endregion [ Notification ]
 
-                        // Closing here covers only the edit path. The connection opened earlier in
-                        // this method and the ones opened by GetPropertyType are not closed here.
+                        // Closing here covers only the edit path's own connection.
                         objDB.closeConnection();
                     }
 
@@ -862,8 +862,8 @@ namespace EvlaVia
         }
         /// <summary>
         /// Marks the focused transition "D" and records it for the designer. It then renumbers the
-        /// rows from the focused one downward, starting at the deleted row's ORDERNO. For example,
-        /// deleting order 2 of 1,2,3,4 gives the rows 2,3,4 the numbers 2,3,4 before the deleted
+        /// rows below the focused one, starting at the deleted row's ORDERNO. For example,
+        /// deleting order 2 of 1,2,3,4 gives the rows 3,4 the numbers 2,3 before the deleted
         /// row is removed, so the remaining rows read 1,2,3.
         /// </summary>
         private void DeleteTrans()
@@ -879,7 +879,7 @@ namespace EvlaVia
                     ((WFSteps)Session["OBJSTEP"]).DELETEDSTEPTRANSITIONS.Add(objWFTrans);
                     int _count = objWFTrans.ORDERNO;
 
-                    for (int i = GrdTrans.FocusedRowIndex; i <= GrdTrans.VisibleRowCount - 1; i++)
+                    for (int i = GrdTrans.FocusedRowIndex + 1; i <= GrdTrans.VisibleRowCount - 1; i++)
                     {
                         WFStepTransitions objWFTrans_1 = (WFStepTransitions)_GT_Data.Find(m => m.TRANSID == GrdTrans.GetRowValues(i, "TRANSID").ToString());
                         objWFTrans_1.ORDERNO = Convert.ToInt16(_count);
@@ -1097,9 +1097,16 @@ namespace EvlaVia
         {
             try
             {
-                objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
-                objDB.OpenConnection();
-                return objDB.cmdExecuteScalar("SELECT DATATYPE FROM PROPERTIES WHERE PROPERTYID='" + PropID.Replace("'", "''") + "'").ToString();
+                DBOperation.clsSQLDBOperation objPropDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
+                try
+                {
+                    objPropDB.OpenConnection();
+                    return objPropDB.cmdExecuteScalar("SELECT DATATYPE FROM PROPERTIES WHERE PROPERTYID='" + PropID.Replace("'", "''") + "'").ToString();
+                }
+                finally
+                {
+                    objPropDB.closeConnection();
+                }
             }
             catch (Exception ex)
             {
@@ -1255,9 +1262,7 @@ namespace EvlaVia
             }
         }
         /// <summary>
-        /// Removes rows whose ATTACHMENTID equals the id. Because i still advances after RemoveAt,
-        /// the row right after a removed one is not checked, so two adjacent duplicates leave one
-        /// behind.
+        /// Removes rows whose ATTACHMENTID equals the id, including adjacent duplicates.
         /// </summary>
         private void RemoveUser(string FileID, DataTable dtDoc)
         {
@@ -1268,6 +1273,7 @@ namespace EvlaVia
                     if (dtDoc.Rows[i]["ATTACHMENTID"].ToString() == FileID)
                     {
                         dtDoc.Rows.RemoveAt(i);
+                        i--;
                     }
                 }
                 ViewState["dtUser"] = dtDoc;
@@ -1655,9 +1661,8 @@ namespace EvlaVia
                     {
                         foreach (WFStepTransitions wtrans in wstep.STEPTRANSITIONS)
                         {
-                            // Both lookup values are read without a null check when automatic
-                            // transition is enabled.
-                            if ((wtrans.TRANSID == glkpAutoTransTo.Value.ToString()) || (wtrans.TRANSID == glkpAutoTransElse.Value.ToString()))
+                            // A lookup with no selection is read as an empty string.
+                            if ((wtrans.TRANSID == Convert.ToString(glkpAutoTransTo.Value)) || (wtrans.TRANSID == Convert.ToString(glkpAutoTransElse.Value)))
                             {
                                 StepList.Add(wtrans.MOVESTOSTEP);
                             }
