@@ -291,8 +291,6 @@ namespace EvlaVia
                         dvTransAction.SetActionValue(ctlWFActions.ActionType.RenameFile, ((WFStepTransitions)Session["OBJTRANS"]).TransRenameFile, ((WFStepTransitions)Session["OBJTRANS"]).TransRenameFile);
                         dvTransAction.SetActionValue(ctlWFActions.ActionType.EmailTemplate, ((WFStepTransitions)Session["OBJTRANS"]).TransEmailTemplate, ((WFStepTransitions)Session["OBJTRANS"]).TransEmailTemplate);
                         dvTransAction.SetActionValue(ctlWFActions.ActionType.ConvertToPdf, ((WFStepTransitions)Session["OBJTRANS"]).TRANSCONVERTTOPDF, ((WFStepTransitions)Session["OBJTRANS"]).TRANSCONVERTTOPDF);
-
-                        objDB.closeConnection();
                     }
                     if (this.hdnMadatoryIndex.Value == "")
                     {
@@ -434,7 +432,11 @@ namespace EvlaVia
             }
             finally
             {
-                ScriptManager.RegisterClientScriptBlock(this, base.GetType(), "alert", "HideProcessWindow();", true);
+                ScriptManager.RegisterClientScriptBlock(this, base.GetType(), "HideProcessWindow", "HideProcessWindow();", true);
+                if (objDB != null)
+                {
+                    objDB.closeConnection();
+                }
             }
         }
 
