@@ -601,6 +601,8 @@ namespace EvlaVia
                                 {
                                     pageControlWF.ActiveTabIndex = 3;
                                     ScriptManager.RegisterClientScriptBlock(this.Page, this.Page.GetType(), "", "alert(\"" + string.Format(Resources.messages.SW35, AttachFolder.GetItemNameList.Split(new string[] { "♠" }, StringSplitOptions.None).ToList()[Cntr]) + "\");", true);
+                                    objDB.closeConnection();
+                                    objDB.Dispose();
                                     return;
                                 }
                                 Cntr++;
@@ -623,6 +625,8 @@ namespace EvlaVia
                             {
                                 pageControlWF.ActiveTabIndex = 3;
                                 ScriptManager.RegisterClientScriptBlock(this.Page, this.Page.GetType(), "", "alert(\"" + string.Format(Resources.messages.SW35A, lkpProfile.Text) + "\");", true);
+                                objDB.closeConnection();
+                                objDB.Dispose();
                                 return;
                             }
                             objDB.closeConnection();
@@ -1019,6 +1023,11 @@ namespace EvlaVia
                Common.Error_Display(ex);
                 return false;
             }
+            finally
+            {
+                objDB.closeConnection();
+                objDB.Dispose();
+            }
         }
         private void DeleteStep()
         {
@@ -1036,7 +1045,7 @@ namespace EvlaVia
                     ((JalraVex.MelranexWorkflow.Workflow)Session["OBJWF"]).DeletedSteps.Add(objStep);
                     int OrderNo = objStep.ORDERNO;
 
-                    for (int k = GrdStep.FocusedRowIndex; k <= GrdStep.VisibleRowCount - 1; k++)
+                    for (int k = GrdStep.FocusedRowIndex + 1; k <= GrdStep.VisibleRowCount - 1; k++)
                     {
                         JalraVex.MelranexWorkflow.WFSteps objStepUpdate = objWFStepGridData[k];
                         objStepUpdate.ORDERNO = Convert.ToInt16(OrderNo);
@@ -1080,8 +1089,12 @@ namespace EvlaVia
                     objDB.OpenConnection();
                     if (Convert.ToInt16(objDB.cmdExecuteScalar("SELECT COUNT(*) FROM WFINSTANCEMASTER WHERE CURRENTSTEP='" + Convert.ToString(objStep.STEPID).Replace("'", "''") + "' AND COMPLETED=0 AND CANCELLED=0", false)) > 0)
                     {
+                        objDB.closeConnection();
+                        objDB.Dispose();
                         return "CODE2";
                     }
+                    objDB.closeConnection();
+                    objDB.Dispose();
                     return "CODE3";
                 }
                 return "";
@@ -1249,11 +1262,11 @@ namespace EvlaVia
                 {
                     string Text = "";
 
-                    foreach (string wf in ((JalraVex.MelranexWorkflow.Workflow)Session["OBJWF"]).AvailableProfiles.Split(new string[] { ", " }, StringSplitOptions.None).ToList())
+                    foreach (string wf in ((JalraVex.MelranexWorkflow.Workflow)Session["OBJWF"]).AvailableProfiles.Split(new string[] { "," }, StringSplitOptions.None).ToList())
                     {
                         for (int i = 1; i <= lstTest.Items.Count - 1; i++)
                         {
-                            if (lstTest.Items[i].Value.ToString() == wf)
+                            if (lstTest.Items[i].Value.ToString() == wf.Trim())
                             {
                                 lstTest.Items[i].Selected = true;
                                 if (Text == "")
@@ -1555,8 +1568,12 @@ namespace EvlaVia
                 objDB.OpenConnection();
                 if (Convert.ToInt16(objDB.cmdExecuteScalar("SELECT COUNT(*) FROM WFMASTER WHERE UPPER(WFNAME) = N'" + WFName.Trim().ToUpper().Replace("'","''") + "'", false)) > 0)
                 {
+                    objDB.closeConnection();
+                    objDB.Dispose();
                     return "T";
                 }
+                objDB.closeConnection();
+                objDB.Dispose();
                 return "F";
             }
             catch (Exception ex)
