@@ -74,7 +74,7 @@ namespace EvlaVia
 
 
                     objWFInstance = new JalraVex.MelranexWorkflow.WFInstance(Convert.ToInt32(WFInstanceID));
-                    string QueueDocID = objWFInstance.DocIDs.Substring(0, 10);
+                    string QueueDocID = objWFInstance.DocIDs.Length >= 10 ? objWFInstance.DocIDs.Substring(0, 10) : objWFInstance.DocIDs;
 
                     objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                     objDB.OpenConnection();
@@ -113,6 +113,7 @@ namespace EvlaVia
                     objWFSteps = new JalraVex.MelranexWorkflow.WFSteps(objWFInstance.CurrentStep);
                     objCurInstanceDetails = objWFInstance.InstanceDetails.Find((JalraVex.MelranexWorkflow.WFinstanceDetails m) => m.ProcessID == objWFInstance.ProcessID);
                     this.ViewState["CurInstanceDetails"] = objCurInstanceDetails;
+                    this.ViewState["IsWFManager"] = blnisWFManager;
                     string strUserName = "";
 
                     if (objCurInstanceDetails.NextParticipant != "")
@@ -281,7 +282,7 @@ namespace EvlaVia
                             btnOK.Attributes.Add("title", i.ACTIONNAME);
                             btnOK.Width = Unit.Pixel(110);
                             btnOK.AutoPostBack = false;
-                            btnOK.Attributes.Add("onclick", "WFActionClick('" + i.TRANSID + "','" + i.ACTIONNAME + "'," + WFInstanceID.ToString() + ")");
+                            btnOK.Attributes.Add("onclick", "WFActionClick('" + i.TRANSID + "','" + HttpUtility.JavaScriptStringEncode(i.ACTIONNAME) + "'," + WFInstanceID.ToString() + ")");
                             divControl.Controls.Add(btnOK);
                             divControl.Attributes.Add("style", "padding-right:3px;width:110px;vertical-align:middle;");
                             Row1.Controls.Add(divControl);
@@ -339,7 +340,8 @@ namespace EvlaVia
 
                         }
 
-                        if (frmName == "CURPARTICIPANTS")
+                        Common.CheckUserLogin(false);
+                        if (frmName == "CURPARTICIPANTS" && Convert.ToBoolean(this.ViewState["IsWFManager"]))
                         {
                             PartiAttachment.AssignDatasource = (DataTable)this.ViewState["dtUser"];
                             if (PartiAttachment.ItemCount != 0)
@@ -365,6 +367,7 @@ namespace EvlaVia
             }
             catch (Exception exp)
             {
+                if (objDB != null) objDB.closeConnection();
                 Common.Error_Display(exp);
             }
         }
@@ -412,7 +415,7 @@ namespace EvlaVia
             try
             {
                 DateTime dt = Convert.ToDateTime(((JalraVex.MelranexWorkflow.WFinstanceDetails)this.ViewState["CurInstanceDetails"]).DueDate);
-                if (dtDueDate.Date != dt)
+                if (dtDueDate.Date != dt && Convert.ToBoolean(this.ViewState["IsWFManager"]))
                 {
                     JalraVex.MelranexWorkflow.WFinstanceDetails Inst = new JalraVex.MelranexWorkflow.WFinstanceDetails();
 
