@@ -144,6 +144,14 @@ namespace EvlaVia
             {
                 Common.Error_Display(ex);
             }
+            finally
+            {
+                if (DB != null)
+                {
+                    DB.closeConnection();
+                    DB = null;
+                }
+            }
         }
     }
 }
