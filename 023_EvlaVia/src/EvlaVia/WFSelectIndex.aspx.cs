@@ -86,6 +86,7 @@ namespace EvlaVia
                 // FLG, PROPERTYVALUE and DTPROPERTYVALUE are placeholder columns added so the grid
                 // has slots for the checkbox and the entered value.
                 DataTable DT = objDB.cmdDataTable("SELECT CAST(0 AS BIT) AS FLG,PROPERTYID,PROPERTYNAME,DATATYPE,CAST('' AS NVARCHAR) AS PROPERTYVALUE,CAST('' AS NVARCHAR) AS DTPROPERTYVALUE,DYNAMIC_TAGS FROM PROPERTIES ORDER BY PROPERTYNAME");
+                objDB.closeConnection();
                 if (hdnPropertyIDs.Value.ToString() != "")
                 {
                     string[] arrID = hdnPropertyIDs.Value.Split(',');
@@ -111,7 +112,7 @@ namespace EvlaVia
                 GrdMain.DataSource = DT;
                 // The bound table is kept in session so GrdMain_DataBinding can rebind the same
                 // rows on later callbacks without querying again.
-                Session["PropertyGridData"] = GrdMain.DataSource;
+                Session["PropertyGridData" + Request["UNIKEY"]] = GrdMain.DataSource;
                 GrdMain.DataBind();
                 // Row selection is cleared after binding; the checked state comes from the FLG
                 // column, not from grid selection.
@@ -186,6 +187,7 @@ namespace EvlaVia
                         // P1 and P2 both hold PROPERTYVALUE, so the text shown and the value
                         // stored are the same string.
                         DataTable DT = objDB.cmdDataTable("SELECT PID, PROPERTYVALUE P1, PROPERTYVALUE P2 FROM PROPERTYVALUE WHERE PROPERTYID ='" + SqlText(e.GetValue("PROPERTYID")) + "' ORDER BY PROPERTYVALUE");
+                        objDB.closeConnection();
                         // A blank first row with PID -8 lets the user leave the value empty.
                         DataRow DR = DT.NewRow();
                         DR["PID"] = "-8";
@@ -285,9 +287,9 @@ namespace EvlaVia
         {
             ASPxGridView PG = (ASPxGridView)sender;
             // Rebinds from the session copy; without it, callbacks would bind the grid to nothing.
-            if (Session["PropertyGridData"] != null)
+            if (Session["PropertyGridData" + Request["UNIKEY"]] != null)
             {
-                GrdMain.DataSource = Session["PropertyGridData"];
+                GrdMain.DataSource = Session["PropertyGridData" + Request["UNIKEY"]];
             }
         }
 
@@ -308,6 +310,8 @@ namespace EvlaVia
                 ASPxComboBox cmb;
                 DevExpress.Web.GridViewDataColumn FLG = GrdMain.Columns["FLG"] as DevExpress.Web.GridViewDataColumn;
                 DevExpress.Web.GridViewDataColumn PV = GrdMain.Columns["DTPROPERTYVALUE"] as DevExpress.Web.GridViewDataColumn;
+                clsSQLDBOperation objLookupDB = new clsSQLDBOperation(Common.GetConnStr());
+                objLookupDB.OpenConnection();
                 for (int i = 0; i <= GrdMain.VisibleRowCount - 1; i++)
                 {
                     // Only checked rows are collected; the editor for each row is found by the
@@ -382,16 +386,13 @@ namespace EvlaVia
                                     // For the first USERGROUP row tempval holds the user's full
                                     // name or group name, not the ID; later rows append cmb.Value,
                                     // the ID.
-                                    if (cmb.Value.ToString().StartsWith("UR"))
+                                    if (Convert.ToString(cmb.Value).StartsWith("UR"))
                                     {
-                                        // objDB is the connection last opened while rows were
-                                        // created, so this lookup needs the grid to have built at
-                                        // least one STATIC or USERGROUP row.
-                                        tempval = objDB.cmdExecuteScalar("SELECT FULLNAME FROM USERMASTER WHERE USERID='" + SqlText(cmb.Value) + "'").ToString();
+                                        tempval = objLookupDB.cmdExecuteScalar("SELECT FULLNAME FROM USERMASTER WHERE USERID='" + SqlText(cmb.Value) + "'").ToString();
                                     }
-                                    else if (cmb.Value.ToString().StartsWith("GR"))
+                                    else if (Convert.ToString(cmb.Value).StartsWith("GR"))
                                     {
-                                        tempval = objDB.cmdExecuteScalar("SELECT GROUPNAME FROM GROUPMASTER WHERE GROUPID='" + SqlText(cmb.Value) + "'").ToString();
+                                        tempval = objLookupDB.cmdExecuteScalar("SELECT GROUPNAME FROM GROUPMASTER WHERE GROUPID='" + SqlText(cmb.Value) + "'").ToString();
                                     }
                                     PROP_IDS = GrdMain.GetRowValues(i, "PROPERTYID").ToString();
                                     PROP_VALUES = cmb.Text.Trim();
@@ -401,13 +402,13 @@ namespace EvlaVia
                                 else
                                 {
                                     string strpropval = "";
-                                    if (cmb.Value.ToString().StartsWith("UR"))
+                                    if (Convert.ToString(cmb.Value).StartsWith("UR"))
                                     {
-                                        strpropval = objDB.cmdExecuteScalar("SELECT FULLNAME FROM USERMASTER WHERE USERID='" + SqlText(cmb.Value) + "'").ToString();
+                                        strpropval = objLookupDB.cmdExecuteScalar("SELECT FULLNAME FROM USERMASTER WHERE USERID='" + SqlText(cmb.Value) + "'").ToString();
                                     }
-                                    else if (cmb.Value.ToString().StartsWith("GR"))
+                                    else if (Convert.ToString(cmb.Value).StartsWith("GR"))
                                     {
-                                        strpropval = objDB.cmdExecuteScalar("SELECT GROUPNAME FROM GROUPMASTER WHERE GROUPID='" + SqlText(cmb.Value) + "'").ToString();
+                                        strpropval = objLookupDB.cmdExecuteScalar("SELECT GROUPNAME FROM GROUPMASTER WHERE GROUPID='" + SqlText(cmb.Value) + "'").ToString();
                                     }
                                     PROP_IDS = PROP_IDS + "," + GrdMain.GetRowValues(i, "PROPERTYID").ToString();
                                     tempval = tempval + "♠" + cmb.Value;
@@ -428,6 +429,7 @@ namespace EvlaVia
                 cbPnlMenu.JSProperties["cpPropertyIDs"] = PROP_IDS;
                 cbPnlMenu.JSProperties["cpPropertyValues"] = tempval;
                 cbPnlMenu.JSProperties["cpDisplayValue"] = DSP_VALUE;
+                objLookupDB.closeConnection();
             }
         }
     }
