@@ -203,6 +203,8 @@ namespace EvlaVia
 
                 DBOperation.clsSQLDBOperation sqlObj = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                 sqlObj.OpenConnection();
+                try
+                {
 
                 DataTable indetable = new DataTable();
 
@@ -248,7 +250,11 @@ namespace EvlaVia
                     indexes.Items.Add(it);
                 }
                 indetable.Dispose();
-                sqlObj.closeConnection();
+                }
+                finally
+                {
+                    sqlObj.closeConnection();
+                }
             }
             catch (Exception ex)
             {
