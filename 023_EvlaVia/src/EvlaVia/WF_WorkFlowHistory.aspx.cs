@@ -74,6 +74,7 @@ namespace EvlaVia
 					{
 						lblFileName.Text = FileName;
 
+						objDB.closeConnection();
 						FillWorkflowLookup();
 					}
 
@@ -542,12 +543,13 @@ namespace EvlaVia
 
 			try
 			{
-				if (e.DataColumn.Name == "COLATTACHMENT")
+				if (e.DataColumn.FieldName == "COLATTACHMENT")
 				{
 					object value = Master_gvWFhistory.GetRowValues(e.VisibleIndex, new string[] { "REFDOCSID" });
 					if (string.IsNullOrEmpty(value.ToString()))
 					{
-						(Master_gvWFhistory.FindRowCellTemplateControl(e.VisibleIndex, e.DataColumn, "Imgbtn") as ASPxImage).ImageUrl = "images\\Flags\\-1.png";
+						ASPxImage img = Master_gvWFhistory.FindRowCellTemplateControl(e.VisibleIndex, e.DataColumn, "Imgbtn") as ASPxImage;
+						if (img != null) img.ImageUrl = "images\\Flags\\-1.png";
 						e.Cell.Enabled = false;
 					}
 				}
@@ -602,6 +604,7 @@ namespace EvlaVia
 
 						for (int j = 0; j <= doclist.Length - 1; j++)
 						{
+							if (!string.IsNullOrEmpty(doclist[j].ToString()) && j < docIdlist.Length)
 							{
 								DevExpress.Web.MenuItem mnuLF = new DevExpress.Web.MenuItem();
 								mnuLF.Text = doclist[j].ToString();
