@@ -44,9 +44,15 @@ namespace EvlaVia
                     ArrayList arl2 = new ArrayList();
                     arl1.Add("TOKENID");
                     arl2.Add(tokenid);
-                    ds = objDB.storeProcedureDataset("SIGNREQUEST_SIGNCERTIFICATE", arl1, arl2, null, null, null, null);
-                    objDB.closeConnection();
-                    objDB.Dispose();
+                    try
+                    {
+                        ds = objDB.storeProcedureDataset("SIGNREQUEST_SIGNCERTIFICATE", arl1, arl2, null, null, null, null);
+                    }
+                    finally
+                    {
+                        objDB.closeConnection();
+                        objDB.Dispose();
+                    }
 
 
                     report.lblcreateddate.Text = (DateTime.Now).ToString();
