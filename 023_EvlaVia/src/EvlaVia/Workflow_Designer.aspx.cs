@@ -302,7 +302,7 @@ namespace EvlaVia
 
                 // RESET ORDER NO....
                 int OrderNo = objStep.ORDERNO;
-                foreach (WFSteps wfs in ((Workflow)HttpContext.Current.Session["OBJWF"]).Steps)
+                foreach (WFSteps wfs in ((Workflow)HttpContext.Current.Session["OBJWF"]).Steps.OrderBy(m => m.ORDERNO))
                 {
                     if (wfs.ORDERNO > OrderNo)
                     {
@@ -714,7 +714,7 @@ namespace EvlaVia
                 {
                     if(wfs.STEPID == StepID)
                     {
-                        foreach (WFStepTransitions wft in wfs.STEPTRANSITIONS)
+                        foreach (WFStepTransitions wft in wfs.STEPTRANSITIONS.OrderBy(m => m.ORDERNO))
                         {
                             if (wft.ORDERNO > OrderNo)
                             {
