@@ -130,9 +130,10 @@ namespace EvlaVia
         private static Emailsetting GetEmailSetting()
         {
             Emailsetting objEmailSetting = new Emailsetting();
+            clsSQLDBOperation DBOperation = null;
             try
             {
-                clsSQLDBOperation DBOperation = new clsSQLDBOperation(Common.GetConnStr());
+                DBOperation = new clsSQLDBOperation(Common.GetConnStr());
                 DBOperation.OpenConnection();
                 System.Data.DataTable dt = new System.Data.DataTable();
                 dt = DBOperation.cmdDataTable("SELECT * FROM SERVERSETTINGS WHERE TAGCATEGORY=0");
@@ -181,6 +182,11 @@ namespace EvlaVia
             }
             catch (Exception ex)
             {
+                if (DBOperation != null)
+                {
+                    DBOperation.closeConnection();
+                    DBOperation.Dispose();
+                }
                 Common.Error_Display(ex);
                 return null;
             }
