@@ -97,8 +97,9 @@ namespace EvlaVia
                     else if ((flgMode == 0 | flgMode == 6))
                     {
                         // Draws the bitmap onto itself in the top-left 16x16 area; the Graphics
-                        // object is not disposed.
-                        System.Drawing.Graphics.FromImage(bmp).DrawImage(bmp, new System.Drawing.Rectangle(0, 0, 16, 16));
+                        // object is disposed after drawing.
+                        using (System.Drawing.Graphics g = System.Drawing.Graphics.FromImage(bmp))
+                            g.DrawImage(bmp, new System.Drawing.Rectangle(0, 0, 16, 16));
                         return bmp;
                     }
                     else
@@ -143,7 +144,8 @@ namespace EvlaVia
                 // The overlay file is disposed after drawing; the caller's icon survives.
                 using (Bitmap bmp = new Bitmap(path))
                 {
-                    System.Drawing.Graphics.FromImage(ExistingIcon).DrawImage(bmp, new System.Drawing.Rectangle(0, 0, 16, 16));
+                    using (System.Drawing.Graphics g = System.Drawing.Graphics.FromImage(ExistingIcon))
+                        g.DrawImage(bmp, new System.Drawing.Rectangle(0, 0, 16, 16));
                     return ExistingIcon;
                 }
             }
@@ -163,7 +165,8 @@ namespace EvlaVia
                 {
                     // DrawImageUnscaled ignores the rectangle's size and draws link.ico at its
                     // native size from the origin.
-                    Graphics.FromImage(ExistingIcon).DrawImageUnscaled(bmp, new System.Drawing.Rectangle(0, 0, 16, 16));
+                    using (Graphics g = Graphics.FromImage(ExistingIcon))
+                        g.DrawImageUnscaled(bmp, new System.Drawing.Rectangle(0, 0, 16, 16));
                     return ExistingIcon;
                 }
             }
