@@ -102,7 +102,7 @@ namespace EvlaVia
                 // mutually exclusive strings, or one row would set up two editors.
                 if (((DataRowView)GrdRow.DataItem)["DATATYPE"].ToString().ToUpper(cl) == "TEXT")
                 {
-                    using (ASPxComboBox TxtPropValue = (ASPxComboBox)GrdRow.Cells[1].FindControl("TxtPropValue"))
+                    ASPxComboBox TxtPropValue = (ASPxComboBox)GrdRow.Cells[1].FindControl("TxtPropValue");
                     {
                         TxtPropValue.TextField = "P1";
                         TxtPropValue.ValueField = "P2";
@@ -331,7 +331,7 @@ namespace EvlaVia
                     {
                         // Outside the home page a date is edited as a single value in M/d/yyyy
                         // format. Stored value first, then a non-blank default, otherwise empty.
-                        using (ASPxDateEdit DtPropValue = (ASPxDateEdit)GrdRow.Cells[1].FindControl("DtPropValue"))
+                        ASPxDateEdit DtPropValue = (ASPxDateEdit)GrdRow.Cells[1].FindControl("DtPropValue");
                         {
                             DtPropValue.EditFormat = EditFormat.Custom;
                             DtPropValue.EditFormatString = "M/d/yyyy";
@@ -373,7 +373,7 @@ namespace EvlaVia
                     // text box shaped by the SAMPLE pattern.
                     if (((DataRowView)GrdRow.DataItem)["MASKID"].ToString().ToUpper(cl) == "")
                     {
-                        using (ASPxSpinEdit SpnPropValue = (ASPxSpinEdit)GrdRow.Cells[1].FindControl("SpnPropValue"))
+                        ASPxSpinEdit SpnPropValue = (ASPxSpinEdit)GrdRow.Cells[1].FindControl("SpnPropValue");
                         {
                             if (((DataRowView)GrdRow.DataItem)["PROPERTYVALUE"].ToString().Trim() != "")
                             {
@@ -400,7 +400,7 @@ namespace EvlaVia
                     }
                     else
                     {
-                        using (ASPxTextBox txtMask_PropVal = (ASPxTextBox)GrdRow.Cells[1].FindControl("txtMask_PropVal"))
+                        ASPxTextBox txtMask_PropVal = (ASPxTextBox)GrdRow.Cells[1].FindControl("txtMask_PropVal");
                         {
 
                             if (((DataRowView)GrdRow.DataItem)["PROPERTYVALUE"].ToString().Trim() != "")
@@ -593,7 +593,7 @@ namespace EvlaVia
                 {
 
 
-                    using (ASPxComboBox CmbPropValue = (ASPxComboBox)GrdRow.Cells[1].FindControl("CmbPropValue"))
+                    ASPxComboBox CmbPropValue = (ASPxComboBox)GrdRow.Cells[1].FindControl("CmbPropValue");
                     {
                         CmbPropValue.TextField = "PROPERTYVALUE";
                         CmbPropValue.ValueField = "PID";
@@ -717,7 +717,7 @@ namespace EvlaVia
 
                 if (((DataRowView)GrdRow.DataItem)["DATATYPE"].ToString().ToUpper(cl) == "EXTERNAL")
                 {
-                    using (ASPxComboBox cmbPropValue = (ASPxComboBox)GrdRow.Cells[1].FindControl("CmbPropValue"))
+                    ASPxComboBox cmbPropValue = (ASPxComboBox)GrdRow.Cells[1].FindControl("CmbPropValue");
                     {
 
 
@@ -774,7 +774,7 @@ namespace EvlaVia
 
                 if (((DataRowView)GrdRow.DataItem)["DATATYPE"].ToString().ToUpper(cl) == "USERGROUP")
                 {
-                    using (ASPxComboBox cmbPropValue = (ASPxComboBox)GrdRow.Cells[1].FindControl("CmbPropValue"))
+                    ASPxComboBox cmbPropValue = (ASPxComboBox)GrdRow.Cells[1].FindControl("CmbPropValue");
                     {
                         // User and group choices depend on the row's DYNAMIC_TAGS. Column 0 is the
                         // display text and column 1 the value, and the lookups below assume they
