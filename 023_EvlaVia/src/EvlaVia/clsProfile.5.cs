@@ -35,7 +35,7 @@ namespace EvlaVia
                     // flg is true when this property id appears in an external-property
                     // PROPERTYIDS list. Such properties are edited in the "TxtPropValue" combo box
                     // instead of the type-specific editor.
-                    if (dtExt_Prop.Select("PROPERTYIDS like '%" + p_id + "%'").Length > 0)
+                    if (dtExt_Prop.Select("',' + PROPERTYIDS + ',' like '%," + p_id + ",%'").Length > 0)
                     {
                         flg = true;
                     }
@@ -81,11 +81,10 @@ namespace EvlaVia
                             {
                                 if (lblPropVal.Value != null)
                                 {
-                                    // ToShortDateString follows the current culture. Under a
-                                    // culture that is not M/d/yyyy, the later ParseExact in the
-                                    // template builders would reject this value.
+                                    // The value is written in the M/d/yyyy form that the later
+                                    // ParseExact in the template builders expects.
                                     DateTime dDate = Convert.ToDateTime(lblPropVal.Value);
-                                    dr["PROPERTYVALUE"] = dDate.ToShortDateString();
+                                    dr["PROPERTYVALUE"] = dDate.ToString("M/d/yyyy", CultureInfo.InvariantCulture);
                                 }
                                 else
                                 {
@@ -677,8 +676,8 @@ namespace EvlaVia
         {
             try
             {
-                // LIKE '%id%' matches the id anywhere within the DEPENDENTON text.
-                foreach (DataRow dr1 in dtExt_prop.Select("DEPENDENTON LIKE '%" + strpropid + "%'"))
+                // LIKE matches the id as a whole entry of the comma-separated DEPENDENTON text.
+                foreach (DataRow dr1 in dtExt_prop.Select("',' + DEPENDENTON + ',' LIKE '%," + strpropid + ",%'"))
                 {
                     // PROPERTYIDS is a comma-separated list. Each id is handled on its own.
                     foreach (string strpid in dr1["PROPERTYIDS"].ToString().Split(','))
@@ -765,9 +764,11 @@ namespace EvlaVia
                 {
                     strFormat = drpropmap[0]["FORMAT"].ToString();
                     // Opens a connection on the class-level DB field. It is closed only at the end
-                    // of this template branch.
+                    // of this template branch, even when an error occurs.
                     DB = new clsSQLDBOperation(Common.GetConnStr());
                     DB.OpenConnection();
+                    try
+                    {
                     foreach (DataRow dr in dtprop.Rows)
                     {
                         if (dr["DATATYPE"].ToString() == "Date")
@@ -873,8 +874,12 @@ namespace EvlaVia
                     {
                         strFormat = strFormat.Replace("<<HH>>", DateTime.Now.ToString("HH"));
                     }
-                    DB.closeConnection();
-                    DB.Dispose();
+                    }
+                    finally
+                    {
+                        DB.closeConnection();
+                        DB.Dispose();
+                    }
                 }
                 // The extension is added before invalid characters are stripped. The extension
                 // therefore goes through the same filter as the rest of the name.
