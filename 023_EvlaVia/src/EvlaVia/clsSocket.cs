@@ -13,8 +13,11 @@ namespace EvlaVia
     public static class clsSocket
     {
         #region "Variables and Constants"
+        [ThreadStatic]
         public static ConnMode strConnectMode;
+        [ThreadStatic]
         private static bool blnScoketSuccess;
+        [ThreadStatic]
         private static Socket clientSocket;
 
         public const string SocketConnect = "CON5";
@@ -68,6 +71,10 @@ namespace EvlaVia
             {
                 strConnectMode = ConnMode.Disconnect;
                 blnScoketSuccess = false;
+                if (clientSocket != null)
+                {
+                    clientSocket.Close();
+                }
             }
         }
 
@@ -370,7 +377,7 @@ namespace EvlaVia
                             return "true";
                         }
                     }
-                    return "true";
+                    return "false";
                 }
                 catch (Exception ex)
                 {
@@ -404,11 +411,15 @@ namespace EvlaVia
                             return true;
                         }
                     }
-                    return true;
+                    return false;
                 }
                 catch (Exception ex)
                 {
-                    return true;
+                    return false;
+                }
+                finally
+                {
+                    SocketClose();
                 }
             }
             else
