@@ -371,7 +371,7 @@ namespace EvlaVia
                 grdMaster.Columns["ASSIGNEDDATE"].Visible = false;
                 grdMaster.Columns["DUEDATE"].VisibleIndex = 6;
                 grdMaster.Columns["PARTICIPANTS"].VisibleIndex = 7;
-                grdMaster.Columns["STEPINSTRUCTIONS"].Visible = false;
+                grdMaster.Columns["STEPINSTRUCTIONS"].VisibleIndex = 8;
 
                 grdMaster.Columns["FILENAME"].Caption = Resources.Resource.WF_Master_col1_caption_docs.ToString();
                 grdMaster.Columns["WFNAME"].Caption = Resources.Resource.WF_Master_col2_caption_workflow.ToString();
