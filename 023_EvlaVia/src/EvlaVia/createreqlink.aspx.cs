@@ -149,6 +149,7 @@ namespace EvlaVia
             catch (Exception ex)
             {
                 Common.Error_Display(ex);
+                if (objDB != null) objDB.closeConnection();
             }
         }
         private bool PerformSave()
@@ -261,6 +262,10 @@ namespace EvlaVia
                 }
                 Common.Error_Display(ex);
                 return false;
+            }
+            finally
+            {
+                objDB.closeConnection();
             }
 
         }
