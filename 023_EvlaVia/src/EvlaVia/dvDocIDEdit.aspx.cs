@@ -291,7 +291,14 @@ namespace EvlaVia
 
                                 }
                             }
-                            odb.storeProcedureNonQuery("DOCID_UPDATE_DELETION", anames, avalues);
+                            try
+                            {
+                                odb.storeProcedureNonQuery("DOCID_UPDATE_DELETION", anames, avalues);
+                            }
+                            finally
+                            {
+                                odb.Dispose();
+                            }
 
                         }
                      }
@@ -328,6 +335,7 @@ namespace EvlaVia
             catch (Exception Ex)
             {
                 Common.Error_Display(Ex);
+                throw;
             }
             finally
             {
