@@ -27,6 +27,10 @@ namespace EvlaVia.eForms
                 {
 
                     string fileName = HttpContext.Current.Request.Headers["Header"].Split(new[] { '?' })[0] + Path.GetFileName(uploadfile.FileName);
+                    if (IsBlockedFileName(fileName))
+                    {
+                        continue;
+                    }
 
                     string strUploadDir = Path.GetFullPath(context.Server.MapPath("../Upload")).TrimEnd(Path.DirectorySeparatorChar) + Path.DirectorySeparatorChar;
                     string strFullPath = Path.GetFullPath(context.Server.MapPath(string.Format("{0}\\{1}", "../Upload", fileName)));
@@ -67,6 +71,21 @@ namespace EvlaVia.eForms
             }
             catch(Exception)
             { }
+        }
+
+        private static readonly string[] BlockedExtensions =
+        {
+            ".asax", ".ascx", ".ashx", ".asmx", ".asp", ".aspx", ".axd", ".config", ".cshtml", ".rem", ".soap", ".svc", ".vbhtml"
+        };
+
+        private static bool IsBlockedFileName(string name)
+        {
+            string trimmed = name.TrimEnd('.', ' ');
+            if (trimmed.IndexOf(':') >= 0)
+            {
+                return true;
+            }
+            return Array.IndexOf(BlockedExtensions, Path.GetExtension(trimmed).ToLowerInvariant()) >= 0;
         }
 
         public bool IsReusable
