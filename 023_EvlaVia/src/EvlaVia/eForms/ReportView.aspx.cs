@@ -191,33 +191,33 @@ namespace EvlaVia.eForms
                                     if (args[1] == "today")
                                         {
                                         DateTime today = DateTime.Today;
-                                        // The range starts at 00:00:01, so a submission stamped
-                                        // exactly at midnight falls outside "today"; the same
-                                        // applies to "yesterday".
-                                        operatorToApply = new BetweenOperator("Sub. Date", new DateTime(today.Year, today.Month, today.Day, 0, 0, 1), new DateTime(today.Year, today.Month, today.Day, 23, 59, 59));
+                                        // The range runs from 00:00:00 to 23:59:59, so a
+                                        // submission stamped exactly at midnight falls inside
+                                        // "today"; the same applies to "yesterday".
+                                        operatorToApply = new BetweenOperator("Sub. Date", new DateTime(today.Year, today.Month, today.Day, 0, 0, 0), new DateTime(today.Year, today.Month, today.Day, 23, 59, 59));
                                         }
                                     else if (args[1] == "yesterday")
                                         {
                                         DateTime yesterday = DateTime.Today.AddDays(-1);
-                                        operatorToApply = new BetweenOperator("Sub. Date", new DateTime(yesterday.Year, yesterday.Month, yesterday.Day, 0, 0, 1), new DateTime(yesterday.Year, yesterday.Month, yesterday.Day, 23, 59, 59));
+                                        operatorToApply = new BetweenOperator("Sub. Date", new DateTime(yesterday.Year, yesterday.Month, yesterday.Day, 0, 0, 0), new DateTime(yesterday.Year, yesterday.Month, yesterday.Day, 23, 59, 59));
                                         }
                                     else if (args[1] == "week")
                                         {
                                         DateTime today = DateTime.Today;
-                                        // DayOfWeek counts Sunday as 0, so 1 - DayOfWeek gives the
-                                        // Monday of this week from Monday to Saturday. On Sunday
-                                        // it gives the next day, e.g. Sunday the 7th gives Monday
-                                        // the 8th, which lies after the range end.
-                                        operatorToApply = new BetweenOperator("Sub. Date", DateTime.Today.AddDays(1 - (int)DateTime.Today.DayOfWeek), new DateTime(today.Year, today.Month, today.Day, 23, 59, 59));
+                                        // DayOfWeek counts Sunday as 0, so (DayOfWeek + 6) % 7
+                                        // gives the days since Monday, and the range starts on the
+                                        // Monday of this week, e.g. Sunday the 7th gives Monday
+                                        // the 1st.
+                                        operatorToApply = new BetweenOperator("Sub. Date", DateTime.Today.AddDays(-(((int)DateTime.Today.DayOfWeek + 6) % 7)), new DateTime(today.Year, today.Month, today.Day, 23, 59, 59));
                                         }
                                     else if (args[1] == "lastweek")
                                         {
                                         DateTime today = DateTime.Today;
-                                        // Start is today minus (DayOfWeek + 6) days and end is the
-                                        // past Sunday at 23:59:59. For Wednesday the 10th
-                                        // (DayOfWeek 3), this gives Monday the 1st to Sunday the
-                                        // 7th.
-                                        operatorToApply = new BetweenOperator("Sub. Date", new DateTime(today.Year, today.Month, today.Day).AddDays(-(int)DateTime.Today.DayOfWeek - 6), new DateTime(today.Year, today.Month, today.Day, 23, 59, 59).AddDays(-(int)DateTime.Today.DayOfWeek));
+                                        // Start is the Monday before this week's Monday and end is
+                                        // the Sunday before this week at 23:59:59. For Wednesday
+                                        // the 10th (DayOfWeek 3), this gives Monday the 1st to
+                                        // Sunday the 7th.
+                                        operatorToApply = new BetweenOperator("Sub. Date", new DateTime(today.Year, today.Month, today.Day).AddDays(-(((int)DateTime.Today.DayOfWeek + 6) % 7) - 7), new DateTime(today.Year, today.Month, today.Day, 23, 59, 59).AddDays(-(((int)DateTime.Today.DayOfWeek + 6) % 7) - 1));
                                         }
                                     else if (args[1] == "month")
                                         {
@@ -230,11 +230,11 @@ namespace EvlaVia.eForms
                                     else if (args[1] == "lastmonth")
                                         {
                                         DateTime today = DateTime.Today;
-                                        // First day of the previous month to the day before the
+                                        // First day of the previous month to one second before the
                                         // first of this month. For any date in March this gives 1
-                                        // February to the last day of February at 00:00, so times
-                                        // later on that last day fall outside the range.
-                                        operatorToApply = new BetweenOperator("Sub. Date", new DateTime(today.Year, today.Month, 1).AddMonths(-1), new DateTime(today.Year, today.Month, 1).AddDays(-1));
+                                        // February to the last day of February at 23:59:59, so the
+                                        // whole last day falls inside the range.
+                                        operatorToApply = new BetweenOperator("Sub. Date", new DateTime(today.Year, today.Month, 1).AddMonths(-1), new DateTime(today.Year, today.Month, 1).AddSeconds(-1));
                                         }
                                     else if (args[1] == "year")
                                         {
@@ -315,22 +315,22 @@ namespace EvlaVia.eForms
                                     if (args[1] == "today")
                                         {
                                         DateTime today = DateTime.Today;
-                                        operatorToApply = new BetweenOperator("Sub. Date", new DateTime(today.Year, today.Month, today.Day, 0, 0, 1), new DateTime(today.Year, today.Month, today.Day, 23, 59, 59));
+                                        operatorToApply = new BetweenOperator("Sub. Date", new DateTime(today.Year, today.Month, today.Day, 0, 0, 0), new DateTime(today.Year, today.Month, today.Day, 23, 59, 59));
                                         }
                                     else if (args[1] == "yesterday")
                                         {
                                         DateTime yesterday = DateTime.Today.AddDays(-1);
-                                        operatorToApply = new BetweenOperator("Sub. Date", new DateTime(yesterday.Year, yesterday.Month, yesterday.Day, 0, 0, 1), new DateTime(yesterday.Year, yesterday.Month, yesterday.Day, 23, 59, 59));
+                                        operatorToApply = new BetweenOperator("Sub. Date", new DateTime(yesterday.Year, yesterday.Month, yesterday.Day, 0, 0, 0), new DateTime(yesterday.Year, yesterday.Month, yesterday.Day, 23, 59, 59));
                                         }
                                     else if (args[1] == "week")
                                         {
                                         DateTime today = DateTime.Today;
-                                        operatorToApply = new BetweenOperator("Sub. Date", DateTime.Today.AddDays(1 - (int)DateTime.Today.DayOfWeek), new DateTime(today.Year, today.Month, today.Day, 23, 59, 59));
+                                        operatorToApply = new BetweenOperator("Sub. Date", DateTime.Today.AddDays(-(((int)DateTime.Today.DayOfWeek + 6) % 7)), new DateTime(today.Year, today.Month, today.Day, 23, 59, 59));
                                         }
                                     else if (args[1] == "lastweek")
                                         {
                                         DateTime today = DateTime.Today;
-                                        operatorToApply = new BetweenOperator("Sub. Date", new DateTime(today.Year, today.Month, today.Day).AddDays(-(int)DateTime.Today.DayOfWeek - 6), new DateTime(today.Year, today.Month, today.Day, 23, 59, 59).AddDays(-(int)DateTime.Today.DayOfWeek));
+                                        operatorToApply = new BetweenOperator("Sub. Date", new DateTime(today.Year, today.Month, today.Day).AddDays(-(((int)DateTime.Today.DayOfWeek + 6) % 7) - 7), new DateTime(today.Year, today.Month, today.Day, 23, 59, 59).AddDays(-(((int)DateTime.Today.DayOfWeek + 6) % 7) - 1));
                                         }
                                     else if (args[1] == "month")
                                         {
@@ -340,7 +340,7 @@ namespace EvlaVia.eForms
                                     else if (args[1] == "lastmonth")
                                         {
                                         DateTime today = DateTime.Today;
-                                        operatorToApply = new BetweenOperator("Sub. Date", new DateTime(today.Year, today.Month, 1).AddMonths(-1), new DateTime(today.Year, today.Month, 1).AddDays(-1));
+                                        operatorToApply = new BetweenOperator("Sub. Date", new DateTime(today.Year, today.Month, 1).AddMonths(-1), new DateTime(today.Year, today.Month, 1).AddSeconds(-1));
                                         }
                                     else if (args[1] == "year")
                                         {
@@ -495,12 +495,13 @@ namespace EvlaVia.eForms
             contentDisposition.DispositionType = type;
             response.AddHeader("Content-Disposition", contentDisposition.ToString());
             response.BinaryWrite(filearray);
-            // CompleteRequest skips the remaining pipeline events. Response.End then throws
-            // ThreadAbortException, which is caught and passed to Common.Error_Display.
+            // CompleteRequest skips the remaining pipeline events, and SuppressContent keeps
+            // the page's own output out of the file after it is flushed.
             HttpContext.Current.ApplicationInstance.CompleteRequest();
             try
                 {
-                response.End();
+                response.Flush();
+                response.SuppressContent = true;
                 }
             catch (Exception ex)
                 {
@@ -581,12 +582,12 @@ namespace EvlaVia.eForms
                                 {
                                 drInstances["EFORMINSTANCEID"] = drPanelData[p1]["EFORMINSTANCEID"];
                                 drInstances["DATE"] = Convert.ToDateTime(drPanelData[p1]["Sub. Date"]).ToString("MM/dd/yyyy");
-                                // Values match a column only when COLNAMEID equals it exactly;
-                                // cols holds names cut at the first ".", so dotted COLNAMEIDs find
-                                // no column here.
-                                if (jsonTable.Columns[w].Caption.ToString() == drPanelData[p1]["COLNAMEID"].ToString())
+                                // Values match a column by the part of COLNAMEID before the
+                                // first ".", the same key cols is built from, so dotted
+                                // COLNAMEIDs land in their shared column.
+                                if (jsonTable.Columns[w].Caption.ToString() == drPanelData[p1]["COLNAMEID"].ToString().Split('.').First())
                                     {
-                                    drInstances[drPanelData[p1]["COLNAMEID"].ToString()] = drPanelData[p1]["COLVALUE"];
+                                    drInstances[drPanelData[p1]["COLNAMEID"].ToString().Split('.').First()] = drPanelData[p1]["COLVALUE"];
                                     break;
                                     }
                                 }
@@ -601,6 +602,7 @@ namespace EvlaVia.eForms
             catch (Exception ex)
                 {
                 Common.Error_Display(ex);
+                return new object();
                 }
             cols.Clear();
             for (int c = 0; c < jsonTable.Columns.Count; c++)
