@@ -157,7 +157,7 @@ namespace EvlaVia.eForms
 
                         PublicLink = webpage + @"eForms/ReportView.aspx?id=" + id;
                         HtmlLinkCode = "<a href=\"" + webpage + @"eForms/ReportView.aspx?id=" + id + "\" target=\"_blank\">" + Resources.eFormResources.A47 + "</a>";
-                        HtmlButtonCode = "<style>.gray{display:inline-block;background:#d9dce0;background:-webkit-gradient(linear,left top,left bottom,from(#f4f3f3),to(#d9dce0));background: -moz-linear-gradient(top,  #f4f3f3,  #d9dce0);filter:  progid:DXImageTransform.Microsoft.gradient(startColorstr='#f4f3f3', endColorstr='#d9dce0');border: 1px solid #9C9C9C;box-shadow: 0 1px #FEFEFE inset;color: #434343;text-shadow: 1px 1px 0 #FFFFFF;-webkit-border-radius:2px;-moz-border-radius:2px;border-radius:2px;margin-top: 3px;padding: 7px 14px;cursor: pointer;font-family: arial;font-size:13px;}</style><a class=\"gray\" onclick=\"javascript:window.open('eForms/ReportView.aspx?id=" + id + "');\">" + Resources.eFormResources.A47 + "</a>";
+                        HtmlButtonCode = "<style>.gray{display:inline-block;background:#d9dce0;background:-webkit-gradient(linear,left top,left bottom,from(#f4f3f3),to(#d9dce0));background: -moz-linear-gradient(top,  #f4f3f3,  #d9dce0);filter:  progid:DXImageTransform.Microsoft.gradient(startColorstr='#f4f3f3', endColorstr='#d9dce0');border: 1px solid #9C9C9C;box-shadow: 0 1px #FEFEFE inset;color: #434343;text-shadow: 1px 1px 0 #FFFFFF;-webkit-border-radius:2px;-moz-border-radius:2px;border-radius:2px;margin-top: 3px;padding: 7px 14px;cursor: pointer;font-family: arial;font-size:13px;}</style><a class=\"gray\" onclick=\"javascript:window.open('" + webpage + "eForms/ReportView.aspx?id=" + id + "');\">" + Resources.eFormResources.A47 + "</a>";
                         JSCode = @"<script type=""text/javascript"">document.onreadystatechange = function () {" +
                        @"if (document.readyState == ""complete"") {" +
                        @"var frame = document.createElement(""iframe"");" +
@@ -169,10 +169,13 @@ namespace EvlaVia.eForms
                        @"divDisplay.appendChild(frame);}}</script>" +
                        @"<div id=""divDisplay""></div>";
 
-                        var barCode = GenerateBarcode(webpage, id);
-                        System.IO.MemoryStream stream = new System.IO.MemoryStream();
-                        barCode.Save(stream, System.Drawing.Imaging.ImageFormat.Png);
-                        byte[] byteImage = stream.ToArray();
+                        byte[] byteImage;
+                        using (var barCode = GenerateBarcode(webpage, id))
+                        using (System.IO.MemoryStream stream = new System.IO.MemoryStream())
+                        {
+                            barCode.Save(stream, System.Drawing.Imaging.ImageFormat.Png);
+                            byteImage = stream.ToArray();
+                        }
                         string Result = Convert.ToBase64String(byteImage);
                         QRCode = "data:image/png;base64," + Result;
                         upPnlShareCode.Update();
@@ -271,6 +274,7 @@ namespace EvlaVia.eForms
             generator.Version = QRCodeVersion.AutoVersion;
             System.Drawing.Bitmap cImage = new System.Drawing.Bitmap(bCodeControl.Width, bCodeControl.Height);
             bCodeControl.DrawToBitmap(cImage, bCodeControl.ClientRectangle);
+            bCodeControl.Dispose();
             return cImage;
         }
     }
