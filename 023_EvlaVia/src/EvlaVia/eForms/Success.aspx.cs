@@ -48,7 +48,7 @@ namespace EvlaVia.eForms
                             if (URL.ToString().ToString().ToUpper(cl).StartsWith("HTTP") == false)
                             { URL = "http://" + URL; }
                             
-                            ScriptManager.RegisterStartupScript(this, typeof(Page), "Alert", "openNewResponse('" + strSubmissionString[0].ToString() + "','" + URL + "','')", true);
+                            ScriptManager.RegisterStartupScript(this, typeof(Page), "Alert", "openNewResponse('" + strSubmissionString[0].ToString() + "','" + HttpUtility.JavaScriptStringEncode(URL) + "','')", true);
                             return;
                         }
                         else
@@ -79,11 +79,11 @@ namespace EvlaVia.eForms
                                     idSubmitFrm_Cont.Controls.Add(createDIV);
                                     int strIndexBT = stThemeData.LastIndexOf(".clsBtn {background: ") + (".clsBtn {background: ").Length + 1;
                                     int strIndexBG = stThemeData.LastIndexOf("form-background=") + ("form-background=").Length + 1;
-                                    if (strIndexBT > 0)
+                                    if (stThemeData.LastIndexOf(".clsBtn {background: ") >= 0 && strIndexBT + 7 <= stThemeData.Length)
                                     {
                                         strButtonColor = stThemeData.Substring(strIndexBT, 7);
                                     }
-                                    if (strIndexBG > 0)
+                                    if (stThemeData.LastIndexOf("form-background=") >= 0 && strIndexBG + 6 <= stThemeData.Length)
                                     {
                                         strBackGroundColor = stThemeData.Substring(strIndexBG, 6);
                                     }
@@ -92,7 +92,7 @@ namespace EvlaVia.eForms
                             }
 
                             string strStyleColors = strButtonColor + '♦' + strBackGroundColor;
-                            ScriptManager.RegisterStartupScript(this, typeof(Page), "Alert", "openNewResponse('" + strSubmissionString[0].ToString() + "','" + URL.Replace("'", "&apos;") +  "','" + strStyleColors + "')", true);
+                            ScriptManager.RegisterStartupScript(this, typeof(Page), "Alert", "openNewResponse('" + strSubmissionString[0].ToString() + "','" + HttpUtility.JavaScriptStringEncode(URL) +  "','" + strStyleColors + "')", true);
                         }
                     }
                 }
