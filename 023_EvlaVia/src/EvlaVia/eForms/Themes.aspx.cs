@@ -146,7 +146,7 @@ namespace EvlaVia.eForms
                         FillThemes();
                         string strnewRecordNewID = System.Convert.ToString(outputArrayList[0]);
                         idThemesList.Value = strnewRecordNewID.ToString();
-                        ScriptManager.RegisterStartupScript(this, typeof(Page), "Alert", "DisplayMessages('Copied successfully');$('#idThemeName').val('" + idThemesList.Items[idThemesList.SelectedIndex].Text.ToString() + "')", true);
+                        ScriptManager.RegisterStartupScript(this, typeof(Page), "Alert", "DisplayMessages('Copied successfully');$('#idThemeName').val('" + HttpUtility.JavaScriptStringEncode(idThemesList.Items[idThemesList.SelectedIndex].Text.ToString()) + "')", true);
                         arOutputColSize.Clear();
                         arlEffectiveDataType.Clear();
                         arOutputColSize.Clear();
@@ -293,7 +293,7 @@ namespace EvlaVia.eForms
             try
             {
                 dt = new DataTable();
-                dt = GetAllThemes();
+                dt = GetAllThemes() ?? new DataTable();
                 idThemesList.DataSource = dt;
                 idThemesList.DataTextField = "THEMENAME";
                 idThemesList.DataValueField = "THEMEID";
