@@ -166,7 +166,8 @@ namespace EvlaVia
                     ASPxComboBox CmbCFStaticValue = ((ASPxComboBox)GrdRow.Cells[1].FindControl("CmbCFStaticValue"));
                     CmbCFStaticValue.TextField = "CUSTFIELDVALUE";
                     CmbCFStaticValue.ValueField = "CFID";
-                    var boundTable = (from myRow in CustomFieldsValues.AsEnumerable() where myRow.Field<string>("CUSTFIELDID") == CFID select myRow).CopyToDataTable();
+                    var staticRows = (from myRow in CustomFieldsValues.AsEnumerable() where myRow.Field<string>("CUSTFIELDID") == CFID select myRow).ToList();
+                    var boundTable = staticRows.Count > 0 ? staticRows.CopyToDataTable() : CustomFieldsValues.Clone();
                     CmbCFStaticValue.DataSource = boundTable;
                     CmbCFStaticValue.DataBind();
                     if (((DataRowView)GrdRow.DataItem)["CUSTFIELDVALUE"].ToString().Trim() != "")
@@ -176,6 +177,7 @@ namespace EvlaVia
             }
             catch (Exception ex)
             {
+                Common.Error_Display(ex);
             }
         }
 
