@@ -27,6 +27,8 @@ namespace EvlaVia
             String UserId = clsAppSetting.ApplicationSetting.UserID;
             DBOperation.clsSQLDBOperation objSuppDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
             objSuppDB.OpenConnection();
+            try
+            {
             if (clsAppSetting.ApplicationSetting.IsAdmin != true)
             {
                 dtTemplate = objSuppDB.cmdDataTable("SELECT TEMPLATEID,TEMPLATENAME FROM SIGNREQUEST_TEMPLATE WHERE (SECURITY='0' AND TEMPLATENAME='" + templtname.Replace("'", "''") + "') OR (USERID='" + (UserId ?? "").Replace("'", "''") + "' AND TEMPLATENAME='" + templtname.Replace("'", "''") + "')");
@@ -42,6 +44,11 @@ namespace EvlaVia
             else
             {
                 return "true";
+            }
+            }
+            finally
+            {
+                objSuppDB.closeConnection();
             }
         }
 	}
