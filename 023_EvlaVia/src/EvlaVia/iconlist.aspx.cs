@@ -38,6 +38,8 @@ namespace EvlaVia
                     DBOperation.clsSQLDBOperation objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                     objDB.OpenConnection();
                     System.Data.DataTable dtIcon = new DataTable();
+                    try
+                    {
                     dtIcon = objDB.cmdDataTable("SELECT * FROM ICONMASTER WHERE ICONTYPE=" +"'"  + (Request["MODE"] ?? "").Replace("'", "''") + "'");
                     dtIcon.Columns.Add("IMAGEURL");
                     for (int i = 0; i <= dtIcon.Rows.Count - 1; i++)
@@ -94,6 +96,11 @@ namespace EvlaVia
                             }
 
                         }
+                    }
+                    }
+                    finally
+                    {
+                        objDB.closeConnection();
                     }
 
                     ASPxDataView1.DataSource = dtIcon;
