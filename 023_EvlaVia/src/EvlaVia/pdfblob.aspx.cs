@@ -18,9 +18,10 @@ namespace EvlaVia
         protected void Page_Load(object sender, EventArgs e)
         {
 
+            clsSQLDBOperation DB = null;
             try
             {
-                clsSQLDBOperation DB = new clsSQLDBOperation(Common.GetConnStr());
+                DB = new clsSQLDBOperation(Common.GetConnStr());
                 DB.OpenConnection();
 
                 string fileid="", filename="";
@@ -82,6 +83,7 @@ namespace EvlaVia
                 }
 
                 DB.closeConnection();
+                DB = null;
 
              
                 Response.Clear();
@@ -111,6 +113,10 @@ namespace EvlaVia
             }
             catch (Exception ex)
             {
+                if (DB != null)
+                {
+                    DB.closeConnection();
+                }
                 Common.Error_Display(ex);
             }
 
