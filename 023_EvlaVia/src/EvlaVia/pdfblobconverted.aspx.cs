@@ -28,10 +28,11 @@ namespace EvlaVia
     {
         protected void Page_Load(object sender, EventArgs e)
         {
+            clsSQLDBOperation db = null;
             try
             {
 
-                clsSQLDBOperation db = new clsSQLDBOperation(Common.GetConnStr());
+                db = new clsSQLDBOperation(Common.GetConnStr());
                 db.OpenConnection();
                 string FILEID = "";
                 string FileName = "";
@@ -160,7 +161,7 @@ namespace EvlaVia
 
                 Response.Clear();
                 Response.Buffer = false;
-                Response.AddHeader("content-disposition", string.Format("attachment;filename=\"{0}\"", HttpUtility.UrlEncode(Path.GetFileName(FileName).ToString().Replace("#", "%23")),Encoding.GetEncoding("ISO-8859-1")).ToString().Replace('+', ' '));
+                Response.AddHeader("content-disposition", string.Format("attachment;filename=\"{0}\"", HttpUtility.UrlEncode((Path.GetFileNameWithoutExtension(FileName) + ".pdf").Replace("#", "%23")),Encoding.GetEncoding("ISO-8859-1")).ToString().Replace('+', ' '));
                 Response.Charset = "";
                 Response.ContentType = Common.GetMimeType(Path.GetFileNameWithoutExtension(FileName) + ".pdf");
 
@@ -176,6 +177,7 @@ namespace EvlaVia
             }
             catch (Exception ex)
             {
+                if (db != null) db.closeConnection();
                 Common.Error_Display(ex);
             }
         }
