@@ -232,7 +232,7 @@ namespace EvlaVia
 
                                             btnUploadRight.Visible = false;
                                         }
-                                        else if (dt.Rows.Count != -1)
+                                        else if (dt.Rows.Count == 1)
                                         {
                                             Session["2FAEmail_" + objRL.TOKENID] = dt.Rows[0]["EMAILEDTO"].ToString();
                                             GenerateandSendOTP(objRL.TOKENID, dt.Rows[0]["EMAILEDTO"].ToString());
@@ -868,6 +868,8 @@ namespace EvlaVia
                 {
                     DBOperation.clsSQLDBOperation objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                     objDB.OpenConnection();
+                    try
+                    {
 
                     string DstFolderId = "";
 
@@ -1431,7 +1433,7 @@ namespace EvlaVia
                         byte[] HashCode;
                         string hextension = "";
                         fieldNames.Add("HASHCODEB");
-                        hextension = System.IO.Path.GetExtension(System.IO.Path.GetExtension(dtFile.Rows[i]["FILENAME"].ToString()));
+                        hextension = System.IO.Path.GetExtension(System.IO.Path.GetExtension(dtFile.Rows[i]["FILENAME"].ToString())).ToUpper(Common.getculture());
                         if (hextension == ".MSG" || hextension == ".EML")
                         {
                             string Emailmsg = Common.GetMsgId(data, hextension);
@@ -1520,15 +1522,15 @@ namespace EvlaVia
                             }
                             else
                             {
-                                senderInfo = txtName.Text.Trim();
+                                senderInfo = HttpUtility.HtmlEncode(txtName.Text.Trim());
                             }
                             if (txtEmail.Text.Trim() != "")
                             {
-                                senderInfo = senderInfo + "&lt;" + txtEmail.Text.Trim() + "&gt;";
+                                senderInfo = senderInfo + "&lt;" + HttpUtility.HtmlEncode(txtEmail.Text.Trim()) + "&gt;";
                             }
                             if (txtCompany.Text.Trim() != "")
                             {
-                                senderInfo = senderInfo + " (" + txtCompany.Text.Trim() + ")";
+                                senderInfo = senderInfo + " (" + HttpUtility.HtmlEncode(txtCompany.Text.Trim()) + ")";
                             }
                         }
                         else
@@ -1539,21 +1541,21 @@ namespace EvlaVia
                             }
                             else
                             {
-                                senderInfo = ViewState["ENAME"].ToString();
+                                senderInfo = HttpUtility.HtmlEncode(ViewState["ENAME"].ToString());
                             }
                             if (ViewState["EMAIL"] != null && ViewState["EMAIL"] != "")
                             {
-                                senderInfo = senderInfo + " &lt;" + ViewState["EMAIL"].ToString() + "&gt;";
+                                senderInfo = senderInfo + " &lt;" + HttpUtility.HtmlEncode(ViewState["EMAIL"].ToString()) + "&gt;";
                             }
                             if (ViewState["COMP"] != null && ViewState["COMP"] != "")
                             {
                                 if (senderInfo != "")
                                 {
-                                    senderInfo = senderInfo + " (" + ViewState["COMP"].ToString() + ")";
+                                    senderInfo = senderInfo + " (" + HttpUtility.HtmlEncode(ViewState["COMP"].ToString()) + ")";
                                 }
                                 else
                                 {
-                                    senderInfo = ViewState["COMP"].ToString() + " ";
+                                    senderInfo = HttpUtility.HtmlEncode(ViewState["COMP"].ToString()) + " ";
                                 }
                             }
                         }
@@ -1561,7 +1563,7 @@ namespace EvlaVia
                         string fileNames = "<ul style='line-height:25px;margin-top:0px;'>";
                         for (Int16 i = 0; i <= dtFile.Rows.Count - 1; i++)
                         {
-                            fileNames = fileNames + "<li>" + System.IO.Path.GetFileName(dtFile.Rows[i]["FILENAME"].ToString()) + "</li>";
+                            fileNames = fileNames + "<li>" + HttpUtility.HtmlEncode(System.IO.Path.GetFileName(dtFile.Rows[i]["FILENAME"].ToString())) + "</li>";
                         }
                         fileNames = fileNames + "</ul>";
 
@@ -1584,7 +1586,7 @@ namespace EvlaVia
                                 fieldNames.Add("EMAILSUBJECT");
                                 fieldValues.Add(string.Format(Resources.Resource.RequestSubject, strName, System.IO.Path.GetFileName(((JalraVex.MelranexRequestLink.RequestLink)System.Web.HttpContext.Current.Session[Request.QueryString["tokenid"]]).LOCATIONPATH)));
                                 fieldNames.Add("EMAILBODY");
-                                fieldValues.Add(string.Format(EmailBody, dtUser.Rows[0]["FULLNAME"].ToString(), senderInfo, txtComments.Text.Trim().Replace(System.Environment.NewLine, "<BR>").Replace("\n", "<BR>"), ((JalraVex.MelranexRequestLink.RequestLink)System.Web.HttpContext.Current.Session[Request.QueryString["tokenid"]]).LOCATIONPATH, fileNames, StrURL));
+                                fieldValues.Add(string.Format(EmailBody, dtUser.Rows[0]["FULLNAME"].ToString(), senderInfo, HttpUtility.HtmlEncode(txtComments.Text.Trim()).Replace(System.Environment.NewLine, "<BR>").Replace("\n", "<BR>"), ((JalraVex.MelranexRequestLink.RequestLink)System.Web.HttpContext.Current.Session[Request.QueryString["tokenid"]]).LOCATIONPATH, fileNames, StrURL));
                                 fieldNames.Add("ATTACHFILEID");
                                 fieldValues.Add(System.DBNull.Value);
                                 objDB.storeProcedureNonQuery("ADDEMAILALERTQUEUE", fieldNames, fieldValues);
@@ -1596,7 +1598,12 @@ namespace EvlaVia
                         }
                     }
                     e.Result = "SUCCESS";
+                    }
+                    finally
+                    {
                     objDB.closeConnection();
+                    objDB.Dispose();
+                    }
                 }
             }
 
@@ -1749,16 +1756,28 @@ namespace EvlaVia
                     var result = objDB.cmdDataTable("SELECT TWOFAOTP, OTPEXPIRY FROM REQUEST_EMAILEDTO WHERE TOKENID='" + token.Replace("'", "''") + "' AND EMAILEDTO = '" + (email ?? "").Replace("'", "''") + "'");
 
                     if (result.Rows.Count == 0)
+                    {
+                        objDB.closeConnection();
+                        objDB.Dispose();
                         return "OTP record not found.";
+                    }
 
                     string savedOtp = result.Rows[0]["TWOFAOTP"].ToString();
                     DateTime otpExpiry = Convert.ToDateTime(result.Rows[0]["OTPEXPIRY"]);
 
                     if (DateTime.Now > otpExpiry)
+                    {
+                        objDB.closeConnection();
+                        objDB.Dispose();
                         return "OTP has expired.";
+                    }
 
                     if (otp != savedOtp)
+                    {
+                        objDB.closeConnection();
+                        objDB.Dispose();
                         return "Invalid OTP.";
+                    }
 
                     //If OTP is Correct clear Off the OTP data from records...
                     objDB.cmdExecuteNonQuery("UPDATE REQUEST_EMAILEDTO SET TWOFAOTP = NULL , OTPEXPIRY = NULL WHERE TOKENID = '" + token.Replace("'", "''") + "' AND EMAILEDTO = '" + (email ?? "").Replace("'", "''") + "'");
