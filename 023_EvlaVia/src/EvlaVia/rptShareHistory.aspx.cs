@@ -53,6 +53,10 @@ namespace EvlaVia
               
                 // Show Data in Report
                 Report.xrReportDt.Text = String.Format(Resources.Resource.rptReportDate, System.DateTime.Now);
+                if (ds.Tables[0].Rows.Count == 0)
+                {
+                    return;
+                }
                 Report.xrSharelink.Text = ds.Tables[0].Rows[0]["SHARELINK"].ToString();
                 Report.xrCreator.Text = ds.Tables[0].Rows[0]["CREATOR"].ToString();
                 Report.xrCreateddt.Text = ds.Tables[0].Rows[0]["CREATIONDATE"].ToString();
@@ -159,6 +163,10 @@ namespace EvlaVia
 
                 // Show Data in Report
                 Report.xrReportDt.Text = String.Format(Resources.Resource.rptReportDate, System.DateTime.Now);
+                if (ds.Tables[0].Rows.Count == 0)
+                {
+                    return;
+                }
                 Report.xrSharelink.Text = ds.Tables[0].Rows[0]["REQUESTLINK"].ToString();
                 Report.xrCreator.Text = ds.Tables[0].Rows[0]["CREATOR"].ToString();
                 Report.xrCreateddt.Text = ds.Tables[0].Rows[0]["CREATIONDATE"].ToString();
@@ -247,7 +255,6 @@ namespace EvlaVia
             if (Request.QueryString["LINK"] == "SR")
             {
                 objDB = new clsSQLDBOperation(Common.GetConnStr());
-                objDB.OpenConnection();
                 SignRequestMaster _ObjDAL = new SignRequestMaster();
 
                 string tokenevents = string.IsNullOrEmpty(Request["tokenid"]) ? "" : Request["tokenid"].ToString().Trim();
@@ -264,9 +271,16 @@ namespace EvlaVia
                 ArrayList parmsData = new ArrayList();
                 parms.Add("TOKENID");
                 parmsData.Add(tokenevents);
-                dt = objDB.storeProcedureDataset("SIGNREQUEST_SIGNCERTIFICATE", parms, parmsData);
-                objDB.closeConnection();
-                objDB.Dispose();
+                objDB.OpenConnection();
+                try
+                {
+                    dt = objDB.storeProcedureDataset("SIGNREQUEST_SIGNCERTIFICATE", parms, parmsData);
+                }
+                finally
+                {
+                    objDB.closeConnection();
+                    objDB.Dispose();
+                }
 
                 Report.lblcreateddate.Text = DateTime.Now.ToString();
 
