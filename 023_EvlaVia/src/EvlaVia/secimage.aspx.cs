@@ -105,22 +105,26 @@ namespace EvlaVia
                     clsGetIcon getIcon = new clsGetIcon();
                     System.Drawing.Bitmap Ibmp = getIcon.GetDefaultIcon(Request["EXT"], chkMode);
                     Response.ContentType = "image/png";
-                    Ibmp.Save(Response.OutputStream, System.Drawing.Imaging.ImageFormat.Png);
+                    using (System.IO.MemoryStream IStream = new System.IO.MemoryStream())
+                    {
+                        Ibmp.Save(IStream, System.Drawing.Imaging.ImageFormat.Png);
+                        IStream.WriteTo(Response.OutputStream);
+                    }
                     Ibmp.Dispose();
                 }
                 else
                 {
                     //Create a new bitmap sized image
-                    System.Drawing.Bitmap Ibmp = new System.Drawing.Bitmap(50, 20);
-                    System.Drawing.Graphics IGraph = System.Drawing.Graphics.FromImage(Ibmp);
+                    using (System.Drawing.Bitmap Ibmp = new System.Drawing.Bitmap(50, 20))
+                    using (System.Drawing.Graphics IGraph = System.Drawing.Graphics.FromImage(Ibmp))
+                    {
                     // Opaque colours have a negative ToArgb value, for example alpha 255 sets the
                     // sign bit. A missing clr converts to 0, which is transparent black.
                     IGraph.Clear(System.Drawing.Color.FromArgb(System.Convert.ToInt32(Request["clr"])));
                     IGraph.DrawRectangle(System.Drawing.Pens.Black, new Rectangle(0, 0, 49, 19));
                     Response.ContentType = "image/bmp";
                     Ibmp.Save(Response.OutputStream, System.Drawing.Imaging.ImageFormat.Bmp);
-                    Ibmp.Dispose();
-                    IGraph.Dispose();
+                    }
                 }
             }
             catch (Exception ex)
