@@ -99,6 +99,7 @@ namespace EvlaVia
                         // session rows.
                         dt.Dispose();
                         dt = dbo.cmdDataTable("SELECT * FROM DUPLICATEFILEFOLDERDETAILS('" + SID.Replace("'", "''") + "','" + DID.Replace("'", "''") + "')");
+                        dbo.closeConnection();
                     }
 
                     
@@ -294,6 +295,7 @@ namespace EvlaVia
         /// </summary>
         private void btnOK_Click()
         {
+            DBOperation.clsSQLDBOperation DBOperation = null;
             try
             {
                 // When the error list is on screen there is nothing to process, so the window is
@@ -376,7 +378,7 @@ namespace EvlaVia
                     Session["DTDUPFILEFOLDER"] = dtUserSelection;
                 }
 
-                DBOperation.clsSQLDBOperation DBOperation = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
+                DBOperation = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                 DBOperation.OpenConnection();
 
                 DataTable dtDestFolder = DBOperation.cmdDataTable("SELECT FOLDERID,SECURITYID,AUDITID,PROFILEID,AUDITINHERIT FROM FOLDERSTRUCTURE WHERE FOLDERID='" + (Request["DEST"] ?? "").Replace("'", "''") + "'");
@@ -740,12 +742,12 @@ namespace EvlaVia
                                 ProcParamSize.Add(10);
 
                                 ProcName.Add("HASHCODEB");
-                                string fileExtn = System.IO.Path.GetExtension(System.IO.Path.GetExtension(dtUserSelection.Rows[j]["NAME"].ToString()));
+                                string fileExtn = System.IO.Path.GetExtension(System.IO.Path.GetExtension(dtUserSelection.Rows[j]["NAME"].ToString())).ToUpper();
                                 // For .MSG and .EML files the hash is computed from the message ID
                                 // taken from the bytes, so the same message gives the same hash
                                 // even when the file bytes differ. Every other file is hashed over
-                                // its content. The comparison is exact, so only the upper-case
-                                // extensions match.
+                                // its content. The extension is upper-cased first, so any case
+                                // matches.
                                 if (fileExtn == ".MSG" || fileExtn == ".EML")
                                 {
                                     string msgid = Common.GetMsgId(blb, fileExtn);
@@ -882,6 +884,8 @@ namespace EvlaVia
             }
             catch (Exception ex)
             {
+                if (DBOperation != null)
+                    DBOperation.closeConnection();
                 Common.Error_Display(ex);
             }
         }
