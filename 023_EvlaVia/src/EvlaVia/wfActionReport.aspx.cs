@@ -62,7 +62,6 @@ namespace EvlaVia
                         {
                             lblFileName.Text = dtInstance.Rows[0]["DOCNAMES"].ToString().Replace("♠", ",");
                         }
-                        objDB.closeConnection();
 
                         cmbWF.DataSource = dtInstance;
                         cmbWF.TextField = "WFINSTANCE";
@@ -84,6 +83,11 @@ namespace EvlaVia
 			{
 				Common.Error_Display(Ex);
 			}
+			finally
+			{
+				if (objDB != null)
+					objDB.closeConnection();
+			}
 		}
 		private void FillWorkflowSteps(int InstanceID)
 		{
@@ -97,7 +101,7 @@ namespace EvlaVia
                 if (dtSteps.Rows.Count > 0)
                 {
                     cmbStep.SelectedIndex = dtSteps.Rows.Count - 1;
-                    FillWorkflowStepParticipantsReport(Convert.ToInt32(dtSteps.Rows[0]["PROCESSID"].ToString()));
+                    FillWorkflowStepParticipantsReport(Convert.ToInt32(dtSteps.Rows[dtSteps.Rows.Count - 1]["PROCESSID"].ToString()));
                 }
 			}
 			catch (Exception Ex)
@@ -164,7 +168,7 @@ namespace EvlaVia
                 {
                     GridViewDataTextColumn clmn = new GridViewDataTextColumn();
                     if (col.DataType == System.Type.GetType("System.DateTime"))
-                        clmn.PropertiesEdit.DisplayFormatString = "g";
+                        ((GridViewDataColumn)datagridview.Columns[col.ColumnName]).PropertiesEdit.DisplayFormatString = "g";
                     clmn.FieldName = col.ColumnName.ToString();
                 }
 
