@@ -28,6 +28,7 @@ namespace RESTMelranex
             int pcount = 0;
             string _sectionID = "";
             LoginDetails objLoginDetail = new LoginDetails();
+            bool dbOpen = false;
             try
             {
                 // The token is checked before anything else, so an invalid session never reaches
@@ -83,6 +84,7 @@ namespace RESTMelranex
                 }
                 DB = new DBOperation.clsSQLDBOperation(connStr);
                 DB.OpenConnection();
+                dbOpen = true;
                 // A null ParentID is sent as an empty string, and single quotes are doubled
                 // because the value is placed inside the SQL string literal. The check compares
                 // the scalar's text with "True".
@@ -629,6 +631,7 @@ namespace RESTMelranex
                     arrSize.Add(1);
                     // A fresh DB object is created and opened before NEWFOLDER runs. The earlier
                     // one was used for the lookups above.
+                    DB.closeConnection();
                     DB = new DBOperation.clsSQLDBOperation(connStr);
                     DB.OpenConnection();
                     DB.storeProcedureNonQuery("NEWFOLDER", arrParam, arrValue, arrType, ref arrReturn, arrDbType, arrSize);
@@ -674,6 +677,7 @@ namespace RESTMelranex
                     }
                     ExecuteStoreProcedurePostMethod(arrParam, arrValue, null, null, null);
                     DB.closeConnection();
+                    dbOpen = false;
                 }
 
                 arrResponse = new ArrayList();
@@ -694,6 +698,10 @@ namespace RESTMelranex
             }
             finally
             {
+                if (dbOpen)
+                {
+                    DB.closeConnection();
+                }
                 // This runs on every path, including the early returns and the exception path. The
                 // "Format" query parameter picks the outgoing response format.
                 ResponseFormat = WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
