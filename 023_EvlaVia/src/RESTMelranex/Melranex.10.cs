@@ -96,7 +96,7 @@ namespace RESTMelranex
                                 var objPreviousDetail = new WFPreviousDetail();
                                 objPreviousDetail.PreDocsId = string.IsNullOrEmpty(objUserAction.AttachDocsID) == true ? System.Convert.ToString(DBNull.Value) : objUserAction.AttachDocsID;
                                 objPreviousDetail.PreDocsName = string.IsNullOrEmpty(objUserAction.AttachDocsName_Log) == true ? System.Convert.ToString(DBNull.Value) : objUserAction.AttachDocsName_Log;
-                                objPreviousDetail.PreviousActionDate = ((objUserAction.ActionDate == null) ? System.Convert.ToDateTime(DBNull.Value) : objUserAction.ActionDate).ToString();
+                                objPreviousDetail.PreviousActionDate = (objUserAction.ActionDate == null) ? System.Convert.ToString(DBNull.Value) : objUserAction.ActionDate.ToString();
                                 objPreviousDetail.PreviousActionBy = objUserAction.ActionBy_Log;
                                 objPreviousDetail.Comments = objUserAction.Comments;
                                 objPreviousDetail.PreviousAction = objCurInstanceDetails.TranstionName_Log;
@@ -167,7 +167,10 @@ namespace RESTMelranex
 
                                     if (UserFromIndex != "")
                                     {
-                                        NextUserName = NextUserId.Replace(strUI, UserFromIndex);
+                                        if (!string.IsNullOrEmpty(NextUserName))
+                                            NextUserName = NextUserName + "," + UserFromIndex;
+                                        else
+                                            NextUserName = UserFromIndex;
                                     }
                                 }
                                 else
@@ -336,6 +339,7 @@ namespace RESTMelranex
             }
             catch (Exception e)
             {
+                if (DB != null) DB.closeConnection();
                 API_WFActionDetail objresult1 = new API_WFActionDetail();
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
@@ -388,6 +392,7 @@ namespace RESTMelranex
                 if (Convert.ToBoolean(SetOwnership))
                 {
                     var res = DB.cmdExecuteScalar("SELECT INSTANCELOCK FROM WFINSTANCEMASTER WHERE INSTANCEID=" + Convert.ToInt32(InstanceID));
+                    DB.closeConnection();
                     bool locked;
                     if (res.ToString() == "-1")
                         locked = false;
@@ -400,6 +405,7 @@ namespace RESTMelranex
                 }
                 else
                 {
+                    DB.closeConnection();
                     LockUnLockProcess(false, Convert.ToInt32(InstanceID), UserID);
                 }
                 FileFolders objresult1 = new FileFolders();
@@ -411,6 +417,7 @@ namespace RESTMelranex
             }
             catch (Exception e)
             {
+                if (DB != null) DB.closeConnection();
                 FileFolders objresult1 = new FileFolders();
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
