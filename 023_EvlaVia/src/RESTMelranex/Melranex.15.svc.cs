@@ -787,7 +787,7 @@ namespace RESTMelranex
                 arrParam.Add("HASHCODEB");
                 byte[] hashcode;
                 string extension;
-                extension = Path.GetExtension((Path.GetExtension(objNewFile.Name.Trim())));
+                extension = Path.GetExtension((Path.GetExtension(objNewFile.Name.Trim()))).ToUpper();
                 if (extension == ".MSG" || extension == ".EML")
                 {
                     string msgid = EvlaVia.Common.GetMsgId(bytContent, extension);
