@@ -769,9 +769,8 @@ namespace RESTMelranex
 
                 arrParam.Add("HASHCODEB");
                 // GetExtension is applied twice, and for a name like "a.MSG" it returns the same
-                // result as once. The comparison is case-sensitive, so ".msg" gets a content hash
-                // rather than a message-id hash.
-                string fileext = System.IO.Path.GetExtension(System.IO.Path.GetExtension(Name.Trim()));
+                // result as once. It is upper-cased, so ".msg" gets a message-id hash too.
+                string fileext = System.IO.Path.GetExtension(System.IO.Path.GetExtension(Name.Trim())).ToUpper();
                 byte[] bytHasheBytes;
                 // Mail files are hashed on their message id, so the same message saved twice with
                 // different bytes gives the same hash.
