@@ -359,10 +359,10 @@ namespace RESTMelranex
                         fields.Add("WFID"); values.Add(DBNull.Value); FieldType.Add(1); returnvalues.Add(SqlDbType.Char); FieldSize.Add(10);
                         string ext1;
                         fields.Add("HASHCODEB");
-                        // The extension is compared case-sensitively against upper-case ".MSG" and
-                        // ".EML". Only those two types are hashed from their message id instead of
-                        // from bytContent.
-                        ext1 = System.IO.Path.GetExtension(System.IO.Path.GetExtension(dtdTemplate.Rows[i]["FILEFOLDERNAME"].ToString()));
+                        // The extension is upper-cased and compared against ".MSG" and ".EML". Only
+                        // those two types are hashed from their message id instead of from
+                        // bytContent.
+                        ext1 = System.IO.Path.GetExtension(System.IO.Path.GetExtension(dtdTemplate.Rows[i]["FILEFOLDERNAME"].ToString())).ToUpper();
                         byte[] bytHash;
                         if (ext1 == ".MSG" || ext1 == ".EML")
                         {
