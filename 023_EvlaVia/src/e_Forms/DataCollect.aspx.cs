@@ -652,7 +652,7 @@ namespace e_Forms
 
                     ParamsNames.Add("HASHCODEB");
                     byte[] hash;
-                    string extHash = System.IO.Path.GetExtension(Path.GetExtension(ReallFiles[i].ToString()));
+                    string extHash = System.IO.Path.GetExtension(Path.GetExtension(ReallFiles[i].ToString())).ToUpper();
                     if (extHash == ".MSG" || extHash == ".EML")
                     {
                         string msgId = EvlaVia.Common.GetMsgId(bytes, extHash);
