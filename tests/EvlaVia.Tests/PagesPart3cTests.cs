@@ -199,5 +199,29 @@ namespace EvlaVia.Tests
             Assert.DoesNotMatch("<span id=\"lblExpire1\"[^>]*display:none", unknown);
             Assert.Contains("This link does not exist or has expired.", unknown);
         }
+
+        [Fact]
+        public void TwoCopiesOfOneMailUploadedThroughARequestLinkGetOneHash()
+        {
+            LoginToExplorer();
+            const string page = "createreqlink.aspx?MODE=N&LOC=FD00000001";
+            string form = http.GetStringAsync(site.Url + page).Result;
+            string token = Regex.Match(form, "id=\"hdnTokenID\" name=\"hdnTokenID\" value=\"([0-9A-F]{32})\"").Groups[1].Value;
+            Post(http, page, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SHARE##" }, { "txtTitle", "Mails" }, { "txtSubject", "Your mails" }, { "tknEmail", "someone@example.org" } });
+            var stranger = Client(new CookieContainer());
+            string link = "requestlink.aspx?tokenid=" + token, upload = stranger.GetStringAsync(site.Url + link).Result, files = "";
+            // the same message (one Message-ID) saved twice, with other bytes, under lower-case extensions as mail programs save it
+            foreach (string name in new[] { "first132.eml", "second132.eml" })
+            {
+                var post = new MultipartFormDataContent();
+                post.Add(new StringContent(Field(upload, "__VIEWSTATE")), "__VIEWSTATE");
+                post.Add(new ByteArrayContent(System.Text.Encoding.UTF8.GetBytes("Message-ID: <minutes132@example.org>\r\nFrom: a@example.org\r\nTo: b@example.org\r\nSubject: Minutes\r\n\r\nSaved as " + name + "\r\n")), "Upload", name);
+                files += Regex.Unescape(Regex.Match(stranger.PostAsync(site.Url + link, post).Result.Content.ReadAsStringAsync().Result, "\"callbackData\":\"([^\"]*)\"").Groups[1].Value);
+            }
+            string listed = Post(stranger, link, upload, new Dictionary<string, string> { { "__EVENTARGUMENT", "AttachFiles##" + files } });
+            Assert.Contains("window['cbMain_result'] = \"SUCCESS\"", Post(stranger, link, listed, new Dictionary<string, string> { { "__EVENTTARGET", "cbMain" }, { "__EVENTARGUMENT", "STARTUPLOAD##" } }));
+            string hash(string name) => System.BitConverter.ToString((byte[])Sql("SELECT HASHCODEB FROM CONTAINER WHERE FILENAME = '" + name + "' AND FOLDERID = 'FD00000001'"));
+            Assert.Equal(hash("first132.eml"), hash("second132.eml"));
+        }
     }
 }
