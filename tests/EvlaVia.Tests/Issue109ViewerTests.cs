@@ -37,6 +37,15 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void ADocumentSentAsPdfIsNamedAsAPdf()
+        {
+            LoginToExplorer();
+            string txt = Upload("UploadFile.aspx?FolderID=FD00000001", "named109.txt", "Name me");
+            var sent = http.GetAsync(site.Url + "pdfblobconverted.aspx?FID=" + txt + "&FNAME=named109.txt").Result;
+            Assert.Equal("named109.pdf", sent.Content.Headers.ContentDisposition.FileName.Trim('"'));
+        }
+
+        [Fact]
         public void DownloadGivesTheDocumentAndCloseHidesTheViewer()
         {
             string main = LoginToExplorer(), id = Upload("UploadFile.aspx?FolderID=FD00000001", "shown109.txt", "Shown text");
