@@ -116,6 +116,18 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void AWorkflowRunsActionDetailsListAPreviousActionThatHasNoDate()
+        {
+            Sql("INSERT INTO WFINSTANCEMASTER (INSTANCEID, WFID, WFNAME_LOG, DOCIDS, INITIATEDATE, INITIATEDBY_LOG, PROCESSID, CURRENTSTEP, CURRENTSTEPNAME) VALUES (951, 'WF95000001', 'Leave', 'FL00000001', GETDATE(), 'ADMIN', 9512, 'ST00000952', 'Grant')");
+            Sql("INSERT INTO WFINSTANCEDETAILS (PROCESSID, PREVPROCESSID, INSTANCEID, STEPID, STEPNAME_LOG, PREVSTEPNAME_LOG, ASSIGNEDDATE, ASSIGNTYPE) VALUES (9511, 0, 951, 'ST00000951', 'Ask', NULL, GETDATE(), 3), (9512, 9511, 951, 'ST00000952', 'Grant', 'Ask', GETDATE(), 0)");
+            // the action by which the run left its first step, its date not kept
+            Sql("INSERT INTO WFUSERACTIONS (USERACTIONID, PROCESSID, ACTIONBY_LOG, ACTIONDATE, TRANSITIONNAME_LOG, COMMENTS, STEPNAME) VALUES (9511, 9511, 'ADMIN', NULL, 'Send', 'two days off', 'Ask')");
+            string details = Get("GetWFActionDetails?TokenID=" + Token() + "&InstanceID=951");
+            Assert.Contains("<StatusCode>0</StatusCode>", details);
+            Assert.Contains("two days off", details);
+        }
+
+        [Fact]
         public void BehindATokenTheApiImportsAFileIntoAFolder()
         {
             string token = Token();
