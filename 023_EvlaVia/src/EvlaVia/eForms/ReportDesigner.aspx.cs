@@ -106,12 +106,15 @@ namespace EvlaVia.eForms
                         }
                         PublicLink = HostName + "eForms/ReportView.aspx?id=" + PublicKeyE;
                         HtmlLinkCode = "<a href=\"" + HostName + "eForms/ReportView.aspx?id=" + PublicKeyE + "\" target=\"_blank\">" + Resources.eFormResources.A47 + "</a>";
-                        HtmlButtonCode = "<style>.gray{display:inline-block;background:#d9dce0;background:-webkit-gradient(linear,left top,left bottom,from(#f4f3f3),to(#d9dce0));background: -moz-linear-gradient(top,  #f4f3f3,  #d9dce0);filter:  progid:DXImageTransform.Microsoft.gradient(startColorstr='#f4f3f3', endColorstr='#d9dce0');border: 1px solid #9C9C9C;box-shadow: 0 1px #FEFEFE inset;color: #434343;text-shadow: 1px 1px 0 #FFFFFF;-webkit-border-radius:2px;-moz-border-radius:2px;border-radius:2px;margin-top: 3px;padding: 7px 14px;cursor: pointer;font-family: arial;font-size:13px;}</style><a class=\"gray\" onclick=\"javascript:window.open('eForms/ReportView.aspx?id=" + PublicKeyE + "');\">" + Resources.eFormResources.A47 + "</a>";
+                        HtmlButtonCode = "<style>.gray{display:inline-block;background:#d9dce0;background:-webkit-gradient(linear,left top,left bottom,from(#f4f3f3),to(#d9dce0));background: -moz-linear-gradient(top,  #f4f3f3,  #d9dce0);filter:  progid:DXImageTransform.Microsoft.gradient(startColorstr='#f4f3f3', endColorstr='#d9dce0');border: 1px solid #9C9C9C;box-shadow: 0 1px #FEFEFE inset;color: #434343;text-shadow: 1px 1px 0 #FFFFFF;-webkit-border-radius:2px;-moz-border-radius:2px;border-radius:2px;margin-top: 3px;padding: 7px 14px;cursor: pointer;font-family: arial;font-size:13px;}</style><a class=\"gray\" onclick=\"javascript:window.open('" + HostName + "eForms/ReportView.aspx?id=" + PublicKeyE + "');\">" + Resources.eFormResources.A47 + "</a>";
                         JSCode = "<script type=\"text/javascript\">document.onreadystatechange = function () {if (document.readyState == \"complete\") {var frame = document.createElement(\"iframe\");frame.id = 'eForm'; frame.frameBorder = '0'; frame.height = '100%';frame.width = '100%';frame.src = '" + HostName + "eForms/ReportView.aspx?id=" + PublicKeyE + "';divDisplay.appendChild(frame);}}</script><div id=\"divDisplay\"></div>";
-                        Bitmap codeMatrixImage = GenerateBarcode(HostName, PublicKeyE);
-                        System.IO.MemoryStream ms = new System.IO.MemoryStream();
-                        codeMatrixImage.Save(ms, System.Drawing.Imaging.ImageFormat.Png);
-                        string strBase64 = Convert.ToBase64String(ms.ToArray());
+                        string strBase64;
+                        using (Bitmap codeMatrixImage = GenerateBarcode(HostName, PublicKeyE))
+                        using (System.IO.MemoryStream ms = new System.IO.MemoryStream())
+                        {
+                            codeMatrixImage.Save(ms, System.Drawing.Imaging.ImageFormat.Png);
+                            strBase64 = Convert.ToBase64String(ms.ToArray());
+                        }
                         QRCode = "data:image/png;base64," + strBase64;
                     }
                 }
@@ -350,12 +353,15 @@ namespace EvlaVia.eForms
 
                         PublicLink = HostName + "eForms/ReportView.aspx?id=" + PublicKeyE;
                         HtmlLinkCode = "<a href=\"" + HostName + "eForms/ReportView.aspx?id=" + PublicKeyE + "\" target=\"_blank\">" + Resources.eFormResources.A47 + "</a>";
-                        HtmlButtonCode = "<style>.gray{display:inline-block;background:#d9dce0;background:-webkit-gradient(linear,left top,left bottom,from(#f4f3f3),to(#d9dce0));background: -moz-linear-gradient(top,  #f4f3f3,  #d9dce0);filter:  progid:DXImageTransform.Microsoft.gradient(startColorstr='#f4f3f3', endColorstr='#d9dce0');border: 1px solid #9C9C9C;box-shadow: 0 1px #FEFEFE inset;color: #434343;text-shadow: 1px 1px 0 #FFFFFF;-webkit-border-radius:2px;-moz-border-radius:2px;border-radius:2px;margin-top: 3px;padding: 7px 14px;cursor: pointer;font-family: arial;font-size:13px;}</style><a class=\"gray\" onclick=\"javascript:window.open('eForms/ReportView.aspx?id=" + PublicKeyE + "');\">"+ Resources.eFormResources.A47 + "</a>";
+                        HtmlButtonCode = "<style>.gray{display:inline-block;background:#d9dce0;background:-webkit-gradient(linear,left top,left bottom,from(#f4f3f3),to(#d9dce0));background: -moz-linear-gradient(top,  #f4f3f3,  #d9dce0);filter:  progid:DXImageTransform.Microsoft.gradient(startColorstr='#f4f3f3', endColorstr='#d9dce0');border: 1px solid #9C9C9C;box-shadow: 0 1px #FEFEFE inset;color: #434343;text-shadow: 1px 1px 0 #FFFFFF;-webkit-border-radius:2px;-moz-border-radius:2px;border-radius:2px;margin-top: 3px;padding: 7px 14px;cursor: pointer;font-family: arial;font-size:13px;}</style><a class=\"gray\" onclick=\"javascript:window.open('" + HostName + "eForms/ReportView.aspx?id=" + PublicKeyE + "');\">"+ Resources.eFormResources.A47 + "</a>";
                         JSCode = "<script type=\"text/javascript\">document.onreadystatechange = function () {if (document.readyState == \"complete\") {var frame = document.createElement(\"iframe\");frame.id = 'eForm'; frame.frameBorder = '0'; frame.height = '100%';frame.width = '100%';frame.src = '" + HostName + "eForms/ReportView.aspx?id=" + PublicKeyE + "';divDisplay.appendChild(frame);}}</script><div id=\"divDisplay\"></div>";
-                        Bitmap codeMatrixImage = GenerateBarcode(HostName, PublicKeyE);
-                        System.IO.MemoryStream ms = new System.IO.MemoryStream();
-                        codeMatrixImage.Save(ms, System.Drawing.Imaging.ImageFormat.Png);
-                        string strBase64 = Convert.ToBase64String(ms.ToArray());
+                        string strBase64;
+                        using (Bitmap codeMatrixImage = GenerateBarcode(HostName, PublicKeyE))
+                        using (System.IO.MemoryStream ms = new System.IO.MemoryStream())
+                        {
+                            codeMatrixImage.Save(ms, System.Drawing.Imaging.ImageFormat.Png);
+                            strBase64 = Convert.ToBase64String(ms.ToArray());
+                        }
                         QRCode = "data:image/png;base64," + strBase64;
                         upPnlShare.Update();
                     }
@@ -478,6 +484,7 @@ namespace EvlaVia.eForms
             symbology.Version = DevExpress.XtraPrinting.BarCode.QRCodeVersion.AutoVersion;
             Bitmap bitmap = new Bitmap(barcode1.Width, barcode1.Height);
             barcode1.DrawToBitmap(bitmap, barcode1.ClientRectangle);
+            barcode1.Dispose();
             return bitmap;
         }
         protected void idGridAutoFilter_DataBinding(object sender, EventArgs e)
