@@ -191,10 +191,13 @@ namespace e_Forms
                     JSCode = "<script type=\"text/javascript\">document.onreadystatechange = function () {if (document.readyState == \"complete\") {var frame = document.createElement(\"iframe\");frame.id = 'eForm'; frame.frameBorder = '0'; frame.height = '100%';frame.width = '100%';frame.src = '" + sHostName + "eForms/DataCollect.aspx?eid=" + Encrypted + "';divDisplay.appendChild(frame);}}</script><div id=\"divDisplay\"></div>";
                     QRCode ="";
 
-                    Bitmap bitmap = GenerateBarcode(sHostName, Encrypted);
-                    MemoryStream qrStream = new MemoryStream();
-                    bitmap.Save(qrStream, System.Drawing.Imaging.ImageFormat.Png);
-                    string Base64String = Convert.ToBase64String(qrStream.ToArray());
+                    string Base64String;
+                    using (Bitmap bitmap = GenerateBarcode(sHostName, Encrypted))
+                    using (MemoryStream qrStream = new MemoryStream())
+                    {
+                        bitmap.Save(qrStream, System.Drawing.Imaging.ImageFormat.Png);
+                        Base64String = Convert.ToBase64String(qrStream.ToArray());
+                    }
                     QRCode = "data:image/png;base64," + Base64String;
 
                     // Setting the values based on stored information
@@ -1168,6 +1171,7 @@ namespace e_Forms
 
             Bitmap bitmap = new Bitmap(barCode1.Width, barCode1.Height);
             barCode1.DrawToBitmap(bitmap, barCode1.ClientRectangle);
+            barCode1.Dispose();
 
             return bitmap;
         }
