@@ -139,6 +139,16 @@ namespace EvlaVia.Tests
     
 
         [Fact]
+        public void AGlobalCounterTheProcedureRefusesIsReportedAsFailed()
+        {
+            LoginToExplorer();
+            // "1,000" is no number for DOCID_GLOBALCOUNTER's cast: the page method must not answer as if it were saved
+            var call = new StringContent("{\"globalcounter\":\"1,000\"}", Encoding.UTF8, "application/json");
+            Assert.False(http.PostAsync(site.Url + "dvDocIDEdit.aspx/globalCounterEntry", call).Result.IsSuccessStatusCode);
+            Assert.Equal(0, (int)Sql("SELECT COUNT(*) FROM DOCIDSETTINGS WHERE CABINETID = 'FD99999999' AND STARTFROM = '1,000'"));
+        }
+
+        [Fact]
         public void ADocumentIsAddedToTheFavouritesFromItsRowMenu()
         {
             string main = LoginToExplorer();
