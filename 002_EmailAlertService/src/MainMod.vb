@@ -31,9 +31,9 @@ Module mainMod
     Public Sub SetEmailAlertFlagsToRegistry()
 
         Dim dtEmailsettings As New DataTable
+        Dim objDB As clsSQLDBOperation = Nothing
 
         Try
-            Dim objDB As clsSQLDBOperation
             objDB = New clsSQLDBOperation(connectionString)
             objDB.OpenConnection()
 
@@ -120,6 +120,7 @@ Module mainMod
             WriteLogServer(ex.ToString)
         Finally
             dtEmailsettings.Dispose()
+            If objDB IsNot Nothing Then objDB.closeConnection()
         End Try
 
     End Sub
