@@ -1292,6 +1292,7 @@ namespace EvlaVia
                     if (dtDoc.Rows[i]["ATTACHMENTID"].ToString() == FileID)
                     {
                         dtDoc.Rows.RemoveAt(i);
+                        i--;
                     }
                 }
                 ViewState["dtDoc"] = dtDoc;
