@@ -800,11 +800,10 @@ namespace EvlaVia
 
                 ((WFSteps)Session["OBJSTEP"]).AUTOTRANSMODE = AutomaticTransitionMode.NextTransition;
                 ((WFSteps)Session["OBJSTEP"]).AUTOTRANSTO = glkpAutoTransTo.Value == null ? "" : glkpAutoTransTo.Value.ToString();
-                // The else target is kept only for the Condition flag. Its Value is read without a
-                // null check on this path.
+                // The else target is kept only for the Condition flag; no selection is kept as "".
                 if (rdAutoTransFlg2.Checked)
                 {
-                    ((WFSteps)Session["OBJSTEP"]).AUTOTRANSELSE = glkpAutoTransElse.Value.ToString();
+                    ((WFSteps)Session["OBJSTEP"]).AUTOTRANSELSE = Convert.ToString(glkpAutoTransElse.Value);
                 }
                 else
                 {
