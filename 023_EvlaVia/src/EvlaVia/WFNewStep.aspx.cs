@@ -696,7 +696,7 @@ namespace EvlaVia
             }
             finally
             {
-                ScriptManager.RegisterStartupScript(this, this.GetType(), "alert", "HideProcessWindow();", true);
+                ScriptManager.RegisterStartupScript(this, this.GetType(), "HideProcessWindow", "HideProcessWindow();", true);
             }
         }
         /// <summary>
