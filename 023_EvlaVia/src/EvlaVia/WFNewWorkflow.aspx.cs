@@ -717,7 +717,7 @@ namespace EvlaVia
             finally
             {
                 ScriptManager.RegisterClientScriptBlock(this, this.GetType(),
-                    "alert", "HideProcessWindow();", true);
+                    "HideProcessWindow", "HideProcessWindow();", true);
             }
         }
         private string GetAvailableProfiles()
