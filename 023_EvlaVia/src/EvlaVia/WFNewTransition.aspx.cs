@@ -845,13 +845,12 @@ namespace EvlaVia
         {
             try
             {
-                // The index is not stepped back after RemoveAt, so the row that slides into slot i
-                // is skipped. With two adjacent rows for the same ID, only the first is removed.
                 for (int i = 0; i < dtDoc.Rows.Count; i++)
                 {
                     if (dtDoc.Rows[i]["ATTACHMENTID"].ToString() == FileID)
                     {
                         dtDoc.Rows.RemoveAt(i);
+                        i--;
                     }
                 }
 
