@@ -482,6 +482,7 @@ namespace EvlaVia
                     if (dtDoc.Rows[i]["ATTACHMENTID"].ToString() == FileID)
                     {
                         dtDoc.Rows.RemoveAt(i);
+                        i--;
                     }
                 }
                 ViewState["dtUser"] = dtDoc;
@@ -500,6 +501,7 @@ namespace EvlaVia
                     if (dtDoc.Rows[i]["ATTACHMENTID"].ToString() == FileID)
                     {
                         dtDoc.Rows.RemoveAt(i);
+                        i--;
                     }
                 }
                 ViewState["dtDoc"] = dtDoc;
