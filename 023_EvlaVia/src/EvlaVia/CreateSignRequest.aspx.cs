@@ -617,6 +617,7 @@ namespace EvlaVia
                     if (dtDoc.Rows[i]["ATTACHMENTID"].ToString() == FileID)
                     {
                         dtDoc.Rows.RemoveAt(i);
+                        i--;
                     }
                 }
                 this.ViewState["dtUser"] = dtDoc;
