@@ -297,6 +297,7 @@ namespace EvlaVia
                     if (dtDoc.Rows[i]["ATTACHMENTID"].ToString() == FileID)
                     {
                         dtDoc.Rows.RemoveAt(i);
+                        i--;
                     }
                 }
 
@@ -326,6 +327,7 @@ namespace EvlaVia
                     if (dtDoc.Rows[i]["ATTACHMENTID"].ToString() == FileID)
                     {
                         dtDoc.Rows.RemoveAt(i);
+                        i--;
                     }
                 }
 
