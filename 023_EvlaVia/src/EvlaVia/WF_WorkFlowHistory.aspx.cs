@@ -409,7 +409,7 @@ namespace EvlaVia
 
 						for (int j = 0; j <= doclist.Length - 1; j++)
 						{
-							if (!string.IsNullOrEmpty(doclist[j].ToString()))
+							if (!string.IsNullOrEmpty(doclist[j].ToString()) && j < docIdlist.Length)
 							{
 								DevExpress.Web.MenuItem mnuLF = new DevExpress.Web.MenuItem();
 								mnuLF.Text = doclist[j].ToString();
