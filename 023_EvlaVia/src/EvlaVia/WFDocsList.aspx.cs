@@ -449,6 +449,7 @@ namespace EvlaVia
 
                         for (int j = 0; j <= ArrayName.Length - 1; j++)
                         {
+                            if (ArrayName[j] == "" || j >= ArrayID.Length) continue;
                             DevExpress.Web.MenuItem Row_Mnus = new DevExpress.Web.MenuItem();
 
                             //Icon assign
