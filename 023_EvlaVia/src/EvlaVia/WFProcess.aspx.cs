@@ -465,6 +465,7 @@ namespace EvlaVia
 
                     for (int j = 0; j <= strtext.Length - 1; j++)
                     {
+                        if (strtext[j] == "" || j >= strid.Length) continue;
 
                         DevExpress.Web.MenuItem mnuChild = new DevExpress.Web.MenuItem();
                         mnuChild.Text = strtext[j].ToString();
