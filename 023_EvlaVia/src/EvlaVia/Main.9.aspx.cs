@@ -531,12 +531,12 @@ namespace EvlaVia
                     if ( table.Rows[i]["ATTACHDOCSNAME"].ToString() != "" )
                     {
                         // Attachment names are separated by "♠" and ids by commas, and they are
-                        // paired by position. If there are fewer ids than names, indexing
-                        // strArray2 throws and the catch reports the error.
+                        // paired by position; an empty name or a name without an id is skipped.
                         string[] strArray = table.Rows[i]["ATTACHDOCSNAME"].ToString().Split(new string[] { "♠" }, StringSplitOptions.None);
                         string[] strArray2 = table.Rows[i]["ATTACHDOCSID"].ToString().Split(new string[] { "," }, StringSplitOptions.None);
                         for ( int j = 0; j <= ( strArray.Length - 1 ); j++ )
                         {
+                            if ( strArray[j] == "" || j >= strArray2.Length ) continue;
                             DevExpress.Web.MenuItem item = new DevExpress.Web.MenuItem();
                             item.Text = strArray[j].ToString();
                             item.Name = strArray2[j].ToString();
