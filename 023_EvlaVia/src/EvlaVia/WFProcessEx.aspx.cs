@@ -226,7 +226,10 @@ namespace EvlaVia
                                 int i = 0;
                                 foreach (string docname in objWFUserActions.AttachDocsName_Log.Split(new string[] { "♠" }, StringSplitOptions.None).ToList())
                                 {
-                                    AddDocs(docname, objWFUserActions.AttachDocsID.Split(new string[] { "," }, StringSplitOptions.None)[i].ToString(), null, objWFUserActions.UserActionID.ToString());
+                                    if (docname != "" && i < objWFUserActions.AttachDocsID.Split(new string[] { "," }, StringSplitOptions.None).Length)
+                                    {
+                                        AddDocs(docname, objWFUserActions.AttachDocsID.Split(new string[] { "," }, StringSplitOptions.None)[i].ToString(), null, objWFUserActions.UserActionID.ToString());
+                                    }
                                     i++;
                                 }
                             }
