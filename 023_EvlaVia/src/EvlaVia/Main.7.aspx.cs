@@ -133,7 +133,7 @@ namespace EvlaVia
                            JalraVex.MelranexWorkflow.Workflow objWf = new JalraVex.MelranexWorkflow.Workflow(objWFInstance.WFID);
                            if (objWf.CTRANSCONVERTTOPDF)
                            {
-                               string strID = objWFInstance.DocIDs.Substring(0, 10);
+                               string strID = objWFInstance.DocIDs.Length >= 10 ? objWFInstance.DocIDs.Substring(0, 10) : objWFInstance.DocIDs;
                                if (strID.StartsWith("FL"))
                                {
                                    string[] strParam = objWFInstance.DocNames_Log.Split(Convert.ToChar("♠")).ToArray();
