@@ -219,7 +219,7 @@ namespace EvlaVia
                 clsSQLDBOperation o_clsSQLDBOperation = new clsSQLDBOperation(Common.GetConnStr());
                 o_clsSQLDBOperation.OpenConnection();
                 string DocIDs = o_clsSQLDBOperation.cmdExecuteScalar("SELECT DOCIDS FROM WFINSTANCEMASTER WHERE INSTANCEID =" + Convert.ToInt32(InstanceID).ToString(), false).ToString();
-                DocIDs = DocIDs.Substring(0, 10);
+                DocIDs = DocIDs.Length >= 10 ? DocIDs.Substring(0, 10) : DocIDs;
                 if (DocIDs.StartsWith("FL"))
                 {
                     FileName = o_clsSQLDBOperation.cmdExecuteScalar("SELECT FILENAME FROM CONTAINER WHERE FILEID='" + DocIDs + "'", false).ToString();
