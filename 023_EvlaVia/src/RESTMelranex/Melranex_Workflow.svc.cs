@@ -411,7 +411,7 @@ namespace RESTMelranex
                     Workflow objWF = new Workflow(objWFInstance.WFID);
                     if (objWF.CTRANSCONVERTTOPDF)
                     {
-                        string docid = objWFInstance.DocIDs.Substring(0, 10);
+                        string docid = objWFInstance.DocIDs.Length >= 10 ? objWFInstance.DocIDs.Substring(0, 10) : objWFInstance.DocIDs;
                         if (docid.StartsWith("FL"))
                         {
                             string[] fname = objWFInstance.DocNames_Log.Split(new string[] { "♠" }, StringSplitOptions.None).ToArray();
