@@ -153,7 +153,7 @@ namespace RESTMelranex
                     string NextUserId = (objNextStep.PARTICIPANTS == null) ? System.Convert.ToString(0) : objNextStep.PARTICIPANTS;
                     string NextUserName = "";
                     string WRGroupName = "";
-                    string DocsID = objWFInstance.DocIDs.Substring(0, 10);
+                    string DocsID = objWFInstance.DocIDs.Length >= 10 ? objWFInstance.DocIDs.Substring(0, 10) : objWFInstance.DocIDs;
                     if (objNextStep.PARTICIPANTS != "")
                     {
                         if (NextUserId.Contains("PR"))
