@@ -60,7 +60,7 @@ namespace EvlaVia
                     if (intWFInstID != -1)
                     {
                         WFInstance wf = new WFInstance(intWFInstID);
-                        strFFID = wf.DocIDs.Substring(0, 10);
+                        strFFID = wf.DocIDs.Length >= 10 ? wf.DocIDs.Substring(0, 10) : wf.DocIDs;
                         wf.Dispose();
                     }                    
                     this.ViewState["FFID"] = strFFID;
