@@ -356,6 +356,7 @@ namespace EvlaVia
                 // nor cancelled. Single quotes are doubled because the ID is put straight into the
                 // SQL text. Convert.ToInt16 throws above 32767, and the catch then returns "".
                 int instancescnt = Convert.ToInt16(objDB.cmdExecuteScalar("SELECT COUNT(*) FROM WFINSTANCEMASTER WHERE CURRENTSTEP='" + (stepid ?? "").Replace("'", "''") + "' AND COMPLETED=0 AND CANCELLED=0",false));
+                objDB.closeConnection();
                 if(instancescnt > 0)
                 {
                     return Resources.messages.SW43;
