@@ -43,5 +43,26 @@ namespace EvlaVia.Tests
             Get("WFNewStep.aspx?MODE=E&STEPID=" + Regex.Match(reopened, "data-field=\"STEPID\">([^<]+)<").Groups[1].Value);
             Assert.Contains("value=\"Client85 = Acme\"", Get("WFNewTransition.aspx?MODE=E&TRANSID=" + transId));
         }
+
+        [Fact]
+        public void UserIndexesTickedInThePickerAreHandedBackWithAndWithoutAUserPicked()
+        {
+            Sql("INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE, PROPERTYDESC, DYNAMIC_TAGS) VALUES ('PR0861', 'Approver85', 'UserGroup', 'Approver', N'True♠False♠False'), ('PR0862', 'Checker85', 'UserGroup', 'Checker', N'True♠False♠False')");
+            LoginToExplorer();
+            // Approver85 ticked with Administrator picked, Checker85 ticked with no one picked, OK
+            const string picker = "WFSelectIndex.aspx?UNIKEY=u85&PROPID=&PROPVAL=";
+            string page = Get(picker);
+            var post = new Dictionary<string, string> { { "__EVENTTARGET", "cbPnlMenu" }, { "__EVENTARGUMENT", "Save" } };
+            foreach (var p in new[] { "PR0861:UR0001", "PR0862:" })
+            {
+                string row = Regex.Match(page, "<tr data-key=\"" + p.Split(':')[0] + "\".*?</tr>", RegexOptions.Singleline).Value;
+                string tick = Regex.Match(row, "name=\"([^\"]*chkAdd)\"").Groups[1].Value, user = Regex.Match(row, "name=\"([^\"]*cmbDyUser_\\d+)\"").Groups[1].Value;
+                post[tick] = tick;
+                post[user] = p.Split(':')[1];
+            }
+            string picked = Post(picker, page, post);
+            Assert.Contains("\"cpPropertyIDs\":\"PR0861,PR0862\"", picked);
+            Assert.Contains("\"cpDisplayValue\":\"Approver85 = " + Sql("SELECT FULLNAME FROM USERMASTER WHERE USERID = 'UR0001'") + "; Checker85 = \"", picked);
+        }
     }
 }
