@@ -79,6 +79,17 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void DeletingAMiddleStepMovesTheStepsAfterItUpByOne()
+        {
+            LoginToExplorer();
+            const string wf = "WFNewWorkflow.aspx?MODE=N";
+            string form = Post(wf, Get(wf), new Dictionary<string, string> { { "__EVENTARGUMENT", "CREATESTEPS##Draft,Check,Sign" }, { "txtWFName", "Three steps" } });
+            form = Post(wf, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "DELETESTEP" }, { "GrdStep$FocusedRow", "1" }, { "txtWFName", "Three steps" } });
+            Assert.DoesNotContain("data-field=\"STEPNAME\">Check<", form);
+            Assert.Equal("2", Regex.Match(form, "data-field=\"ORDERNO\"[^>]*>(\\d+)<(?:(?!</tr>).)*data-field=\"STEPNAME\"[^>]*>Sign<", RegexOptions.Singleline).Groups[1].Value);
+        }
+
+        [Fact]
         public void TheWorkflowListCopiesTheFocusedWorkflow()
         {
             Sql("INSERT INTO WFMASTER (WFID, WFNAME, WFDESC, CREATEDBY) VALUES ('WF00000951', 'Abstract review', 'One step', 'UR0001')");
