@@ -90,6 +90,15 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void AWorkflowOpenedForEditShowsAllItsAvailableProfiles()
+        {
+            Sql("INSERT INTO PROFILE (PROFILEID, PROFILENAME, PROFILEDESC) VALUES ('PF0971', 'Invoices971', ''), ('PF0972', 'Orders972', '')");
+            Sql("INSERT INTO WFMASTER (WFID, WFNAME, WFDESC, CREATEDBY, MANAGERS, WATCHERS, AVAILABLEPROFILES) VALUES ('WF00000971', 'Purchase 971', '', 'UR0001', 'UR0001', '', 'PF0971,PF0972')");
+            LoginToExplorer();
+            Assert.Contains("Invoices971,Orders972", Get("WFNewWorkflow.aspx?MODE=E&WFID=WF00000971"));
+        }
+
+        [Fact]
         public void TheWorkflowListCopiesTheFocusedWorkflow()
         {
             Sql("INSERT INTO WFMASTER (WFID, WFNAME, WFDESC, CREATEDBY) VALUES ('WF00000951', 'Abstract review', 'One step', 'UR0001')");
