@@ -361,8 +361,8 @@ namespace EvlaVia
 
                 if (chkDate.Checked == true)
                 {
-                    strQuery += string.Format(" AND (E.EVENTTIME BETWEEN '{0}' AND '{1} 23:59:59')",
-                        dtFromDate.Date.ToString("MM/dd/yyyy", CultureInfo.InvariantCulture), dtToDate.Date.ToString("MM/dd/yyyy", CultureInfo.InvariantCulture));
+                    strQuery += string.Format(" AND (E.EVENTTIME BETWEEN '{0}' AND '{1}T23:59:59')",
+                        dtFromDate.Date.ToString("yyyy-MM-dd'T'HH:mm:ss", CultureInfo.InvariantCulture), dtToDate.Date.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture));
                 }
                 strQuery  += " ORDER BY E.EVENTTIME DESC";
 
@@ -479,8 +479,8 @@ namespace EvlaVia
 
                 if (chkDate.Checked == true)
                 {
-                    strQuery += string.Format(" AND (E.EVENTTIME BETWEEN '{0}' AND '{1} 23:59:59')",
-                        dtFromDate.Date.ToString("MM/dd/yyyy", CultureInfo.InvariantCulture), dtToDate.Date.ToString("MM/dd/yyyy", CultureInfo.InvariantCulture));
+                    strQuery += string.Format(" AND (E.EVENTTIME BETWEEN '{0}' AND '{1}T23:59:59')",
+                        dtFromDate.Date.ToString("yyyy-MM-dd'T'HH:mm:ss", CultureInfo.InvariantCulture), dtToDate.Date.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture));
                 }
                 strQuery  += " ORDER BY E.EVENTTIME DESC";
 
