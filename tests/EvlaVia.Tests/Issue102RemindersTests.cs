@@ -55,5 +55,18 @@ namespace EvlaVia.Tests
             Assert.Equal(0, Convert.ToInt32(Sql("SELECT COUNT(*) FROM TASK WHERE TASKID = 'RD00001020'")));
             Sql("DELETE FROM TASK WHERE TASKID IN ('TK00001020', 'TK00001021', 'TK00001022')");
         }
+
+        [Fact]
+        public void MarkDoneOnARoutedTasksReminderSetsTheRoutedTaskDone()
+        {
+            // a task routed to the user by CLERK, and its reminder moved on (RS, the routed task's copy)
+            Sql("INSERT INTO TASKROUTING (TASKID, TASKTYPE, TASKTITLE, DUEDATE, PRIORITY, OWNERID, USERID, STATUS) VALUES ('TR00001322', 'TASK OUT', 'Review the deed', '2031-03-01', 'N', 'UR0002', 'UR0001', 'C'), "
+                + "('RS00001322', 'TASK OUT', 'Review the deed', '2031-03-01', 'N', 'UR0001', 'UR0001', 'C')");
+            LoginToExplorer();
+            Assert.Contains("OnCloseClick();", Answer("RS00001322", "Review the deed", "optMarkDone"));
+            Assert.Equal("D", Sql("SELECT STATUS FROM TASKROUTING WHERE TASKID = 'TR00001322'"));
+            Assert.Equal(0, Convert.ToInt32(Sql("SELECT COUNT(*) FROM TASKROUTING WHERE TASKID = 'RS00001322'")));
+            Sql("DELETE FROM TASKROUTING WHERE TASKID IN ('TR00001322', 'RS00001322')");
+        }
     }
 }
