@@ -54,6 +54,18 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void SharingAFileSharedAlreadySetsTheLinkItHas()
+        {
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00001323', 'deed.txt', 'Deed', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x6869, 'N')");
+            LoginToExplorer();
+            string token = Share("FL00001323", new Dictionary<string, string>());
+            // the dialog opened again as for a new link: its password goes to the file's link
+            Share("FL00001323", new Dictionary<string, string> { { "chkPassword", "chkPassword" }, { "txtPwd", "Secret#1" }, { "txtConfPwd", "Secret#1" } });
+            Assert.Equal(1, System.Convert.ToInt32(Sql("SELECT COUNT(*) FROM SHARELINK WHERE FFID = 'FL00001323'")));
+            Assert.Contains("promptPassword();", Client(new CookieContainer()).GetStringAsync(site.Url + "SharedLink.aspx?TokenID=" + token).Result);
+        }
+
+        [Fact]
         public void ASignRequestChecksItsRecipientsAndOptionsBeforeItIsSent()
         {
             Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000903', 'lease.pdf', 'Lease', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x25504446, 'N')");
