@@ -74,6 +74,14 @@ namespace EvlaVia
                         return;
                     }                   
 
+                    if (!Common.IsDrawer(strFFID) && !Common.FileFolderRight(strFFID, RIGHT.LIST))
+                    {
+                        lblProfile1.Visible = false;
+                        PnlProfile_BtnEditProfile.Visible = false;
+                        tbgeneral.Attributes.Add("style", "display:none");
+                        return;
+                    }
+
                     clsSQLDBOperation objClsDbOperations = new clsSQLDBOperation(Common.GetConnStr());
 
                     objClsDbOperations.OpenConnection();
@@ -87,6 +95,8 @@ namespace EvlaVia
                     objParameterCollection.Add("FFID");
                     objParameterValueCollection.Add(strFFID);
 
+                    try
+                    {
                     using (DataSet ds = objClsDbOperations.storeProcedureDataset("GETFILEFOLDERINFO", objParameterCollection, objParameterValueCollection, null, null, null, null))
                     {
                     if (strFFID.StartsWith("FL") == true)
@@ -152,7 +162,7 @@ namespace EvlaVia
                             {
                                 trVer.Attributes.Add("style", "display:none");
                             }
-                            lblVernotes.Text = string.Format("<b>{0}</b> - {1}", ds.Tables[0].Rows[0]["VERNO"].ToString(), ds.Tables[0].Rows[0]["VERSIONNOTE"].ToString());
+                            lblVernotes.Text = string.Format("<b>{0}</b> - {1}", ds.Tables[0].Rows[0]["VERNO"].ToString(), HttpUtility.HtmlEncode(ds.Tables[0].Rows[0]["VERSIONNOTE"].ToString()));
                             if (Convert.ToBoolean(ds.Tables[0].Rows[0]["CHECKOUTFLG"]) == true)
                             {
                                 trModify.Attributes.Add("style", "display:none");
@@ -246,9 +256,10 @@ namespace EvlaVia
                             }
                             else
                             {
+                                clsSQLDBOperation clsDB = null;
                                 try
                                 {
-                                    clsSQLDBOperation clsDB = new clsSQLDBOperation(Common.GetConnStr());
+                                    clsDB = new clsSQLDBOperation(Common.GetConnStr());
                                     clsDB.OpenConnection();
                                     byte[] blob = (byte[])clsDB.cmdExecuteScalar("SELECT ICON FROM ICONMASTER WHERE ICONID=" + ds.Tables[0].Rows[0]["ICONID"]?.ToString(), false);
                                     using (FileStream fs = new FileStream(HttpContext.Current.Server.MapPath("images\\Folder\\" + ds.Tables[0].Rows[0]["ICONID"].ToString() + ".png"), FileMode.Create))
@@ -264,6 +275,10 @@ namespace EvlaVia
                                 {
                                     //In case the icon does not exist
                                     imgFile.Src = string.Format("images/folder/{0}.png", "1");
+                                }
+                                finally
+                                {
+                                    if (clsDB != null) clsDB.closeConnection();
                                 }
                                 
                             }
@@ -348,8 +363,12 @@ namespace EvlaVia
                         }
                     }
                     }
+                    }
+                    finally
+                    {
                     objClsDbOperations.closeConnection();
                     objClsDbOperations.Dispose();
+                    }
 
 
                     #region ACL PROFILE CHECK
@@ -1079,27 +1098,28 @@ namespace EvlaVia
                                     }
                                     else
                                     {
-                                        updatequerystattment = updatequerystattment + ", NOTES =N'" + strnotes.Replace("'", "''").Trim() + "'";
+                                        updatequerystattment = updatequerystattment + ", NOTES =N'" + strNewNotes.Replace("'", "''").Trim() + "'";
                                     }
                                 }
                                 else
                                 {
                                     string strOldNotes = objClsDbOperations.cmdExecuteScalar("SELECT NOTES FROM FOLDERSTRUCTURE WHERE FOLDERID='" + System.IO.Path.GetFileName(this.ViewState["FFID"].ToString()) + "'", false).ToString();
+                                    string strNewNotes = "";
                                     if (strOldNotes != "")
                                     {
-                                        string strNewNotes = string.Format(Resources.Resource.Doc_Notes, Common.GetServerDate_DocNotes(), clsAppSetting.ApplicationSetting.UserFullName, Environment.NewLine, strnotes.Trim(), Environment.NewLine + Environment.NewLine, strOldNotes.Trim());
+                                        strNewNotes = string.Format(Resources.Resource.Doc_Notes, Common.GetServerDate_DocNotes(), clsAppSetting.ApplicationSetting.UserFullName, Environment.NewLine, strnotes.Trim(), Environment.NewLine + Environment.NewLine, strOldNotes.Trim());
                                     }
                                     else
                                     {
-                                        string strNewNotes = string.Format(Resources.Resource.Doc_Notes, Common.GetServerDate_DocNotes(), clsAppSetting.ApplicationSetting.UserFullName, Environment.NewLine, strnotes.Trim(), Environment.NewLine + Environment.NewLine, "");
+                                        strNewNotes = string.Format(Resources.Resource.Doc_Notes, Common.GetServerDate_DocNotes(), clsAppSetting.ApplicationSetting.UserFullName, Environment.NewLine, strnotes.Trim(), Environment.NewLine + Environment.NewLine, "");
                                     }
                                     if (updatequerystattment == "")
                                     {                                        
-                                        updatequerystattment = "UPDATE FOLDERSTRUCTURE SET NOTES =N'" + strnotes.Replace("'", "''").Trim() + "'";
+                                        updatequerystattment = "UPDATE FOLDERSTRUCTURE SET NOTES =N'" + strNewNotes.Replace("'", "''").Trim() + "'";
                                     }
                                     else
                                     {
-                                        updatequerystattment = updatequerystattment + ", NOTES =N'" + strnotes.Replace("'", "''") + "'";
+                                        updatequerystattment = updatequerystattment + ", NOTES =N'" + strNewNotes.Replace("'", "''") + "'";
 
                                     }
                                 }
@@ -1272,7 +1292,7 @@ namespace EvlaVia
                                                             {
                                                                 getUserID = objClsDbOperations.cmdExecuteScalar("SELECT GROUPID FROM GROUPMASTER WHERE GROUPNAME='" + drprop["PROPERTYVALUE"].ToString().Trim().Replace("'", "''") + "'", false).ToString();
                                                             }
-                                                            if (getUserID != "-1" || getUserID != "")
+                                                            if (getUserID != "-1" && getUserID != "")
                                                             {
                                                                 propids = propids + getUserID + '♠';
                                                             }
@@ -1389,7 +1409,7 @@ namespace EvlaVia
 
                                     string sDeleteMessage = "The folder where file/folder is being moved to does not exist or have been deleted by another user.";
 
-                                    if (!Common.IsFileFolderExist(System.IO.Path.GetFileNameWithoutExtension(strcurpath)))
+                                    if (!Common.IsFileFolderExist(System.IO.Path.GetFileNameWithoutExtension(strOutPutValue)))
                                     {
                                         ScriptManager.RegisterClientScriptBlock(this, this.GetType(), "", "window.disp_Error_msg('" + sDeleteMessage + "')", true);
                                         return;
@@ -1496,7 +1516,7 @@ namespace EvlaVia
 
                                 if (appenddesc)
                                 {
-                                    updatequerystattment = "UPDATE CONTAINER SET FILENAME='" + strnewfilename.Replace("'", "''") + "' WHERE FILEID='" + System.IO.Path.GetFileName(this.ViewState["FFID"].ToString()) + "'";
+                                    updatequerystattment = "UPDATE CONTAINER SET FILENAME=N'" + strnewfilename.Replace("'", "''") + "' WHERE FILEID='" + System.IO.Path.GetFileName(this.ViewState["FFID"].ToString()) + "'";
                                     objClsDbOperations.cmdExecuteNonQuery(updatequerystattment);
                                 }
                                 if (blnisfilename)
@@ -1515,7 +1535,7 @@ namespace EvlaVia
                                 }
                                 if (appenddesc)
                                 {
-                                    updatequerystattment = "UPDATE FOLDERSTRUCTURE SET FOLDERNAME='" + strnewfilename.Replace("'", "''") + "' WHERE FOLDERID='" + System.IO.Path.GetFileName(this.ViewState["FFID"].ToString()) + "'";
+                                    updatequerystattment = "UPDATE FOLDERSTRUCTURE SET FOLDERNAME=N'" + strnewfilename.Replace("'", "''") + "' WHERE FOLDERID='" + System.IO.Path.GetFileName(this.ViewState["FFID"].ToString()) + "'";
                                     objClsDbOperations.cmdExecuteNonQuery(updatequerystattment);
                                 }
                                 if (blnisfilename)
@@ -1605,7 +1625,7 @@ namespace EvlaVia
                                                 {
                                                     getUserID = objClsDbOperations.cmdExecuteScalar("SELECT GROUPID FROM GROUPMASTER WHERE GROUPNAME='" + drprop["PROPERTYVALUE"].ToString().Trim().Replace("'", "''") + "'", false).ToString();
                                                 }
-                                                if (getUserID != "-1" || getUserID != "")
+                                                if (getUserID != "-1" && getUserID != "")
                                                 {
                                                     propids = propids + getUserID + '♠';
                                                 }
