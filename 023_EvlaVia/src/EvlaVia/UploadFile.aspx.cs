@@ -28,16 +28,18 @@ namespace EvlaVia
         protected void Page_Load(object sender, EventArgs e)
         {               
             string strResult= "";
+            string strCD = null;
+            clsSQLDBOperation objDBOpration = null;
             try
             {
                 if (Request.Files.Count >0 && Request["FolderID"] != null)
                 {
-                    string strCD = Common.UploadName(Request.Files[0].FileName);
+                    strCD = Common.UploadName(Request.Files[0].FileName);
                     string strFile = Request.Files[0].FileName;
 
                     Request.Files[0].SaveAs(Server.MapPath("~/Upload/" + strCD));
                    
-                    clsSQLDBOperation objDBOpration = new clsSQLDBOperation(Common.GetConnStr());
+                    objDBOpration = new clsSQLDBOperation(Common.GetConnStr());
                     objDBOpration.OpenConnection();
 
                     DataTable tbFolderPermission = objDBOpration.cmdDataTable("SELECT FOLDERID,SECURITYID,AUDITID,PROFILEID,AUDITINHERIT FROM FOLDERSTRUCTURE WHERE FOLDERID='" + Request["FolderID"].Replace("'", "''") + "'");
@@ -339,7 +341,7 @@ namespace EvlaVia
                     arlColumnName.Add("HASHCODEB");
                     byte[] bHash;
 
-                    string extension = Path.GetExtension(Path.GetExtension(strFile));
+                    string extension = Path.GetExtension(Path.GetExtension(strFile)).ToUpper(Common.getculture());
                     if (extension == ".MSG" || extension == ".EML")
                     {
                         string msgID = Common.GetMsgId(b, extension);
@@ -390,6 +392,14 @@ namespace EvlaVia
             catch (Exception ex)
             {
                 strResult = "Ex[Upload]: " + ex.Message;
+                if (objDBOpration != null && objDBOpration.blnConOpen)
+                {
+                    objDBOpration.closeConnection();
+                }
+                if (strCD != null && File.Exists(Server.MapPath("~/Upload/" + strCD)))
+                {
+                    File.Delete(Server.MapPath("~/Upload/" + strCD));
+                }
                 Common.Error_Display(ex);
             }            
             Response.Write(strResult);
