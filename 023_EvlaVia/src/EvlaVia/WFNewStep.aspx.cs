@@ -1356,7 +1356,7 @@ namespace EvlaVia
                 // The root node name and its backslash are stripped so displayed paths are
                 // relative to the root.
                 if (Filename.StartsWith(clsAppSetting.ApplicationSetting.strMainNodeName + "\\"))
-                    Filename = Filename.Replace(clsAppSetting.ApplicationSetting.strMainNodeName + "\\", "");
+                    Filename = Filename.Substring(clsAppSetting.ApplicationSetting.strMainNodeName.Length + 1);
                 using (ClsCheckInOut objInOut = new ClsCheckInOut())
                 {
                     if (objInOut.IsCheckOut(FFID))
