@@ -1487,7 +1487,7 @@ namespace EvlaVia
 
                 if (Filename.StartsWith(clsAppSetting.ApplicationSetting.strMainNodeName + "\\"))
                 {
-                    Filename = Filename.Replace(clsAppSetting.ApplicationSetting.strMainNodeName + "\\", "");
+                    Filename = Filename.Substring(clsAppSetting.ApplicationSetting.strMainNodeName.Length + 1);
                 }
 
                 using (ClsCheckInOut objCheckInOut = new ClsCheckInOut())
