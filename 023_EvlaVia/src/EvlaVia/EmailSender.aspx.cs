@@ -1413,7 +1413,7 @@ namespace EvlaVia
 
                     if (Filename.StartsWith(clsAppSetting.ApplicationSetting.strMainNodeName + @"\"))
                     {
-                        Filename = Filename.Replace(clsAppSetting.ApplicationSetting.strMainNodeName + @"\", "");
+                        Filename = Filename.Substring(clsAppSetting.ApplicationSetting.strMainNodeName.Length + 1);
                     }
                     using (ClsCheckInOut objChk = new ClsCheckInOut())
                     {
