@@ -513,7 +513,7 @@ namespace EvlaVia
 
                 if (Filename.StartsWith(clsAppSetting.ApplicationSetting.strMainNodeName + @"\"))
                 {
-                    Filename = Filename.Replace(clsAppSetting.ApplicationSetting.strMainNodeName + @"\", "");
+                    Filename = Filename.Substring(clsAppSetting.ApplicationSetting.strMainNodeName.Length + 1);
                 }
 
                 using (ClsCheckInOut objCheckOut = new ClsCheckInOut())
