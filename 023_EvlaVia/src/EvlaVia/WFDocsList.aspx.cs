@@ -326,7 +326,7 @@ namespace EvlaVia
                 // MAIN NODE REMOVE
                 if(Filename.StartsWith(clsAppSetting.ApplicationSetting.strMainNodeName + "\\"))
                 {
-                    Filename = Filename.Replace(clsAppSetting.ApplicationSetting.strMainNodeName + "\\","");
+                    Filename = Filename.Substring(clsAppSetting.ApplicationSetting.strMainNodeName.Length + 1);
                 }
                 // MAIN NODE REMOVE
 
