@@ -1116,12 +1116,12 @@ Public Class dvWFTransitionActions
                                     ' a new D2 under the root at F\B.pdf give TOVALUE1 "D1,D2" and
                                     ' TOVALUE "A.pdf;F\B.pdf".
                                     If objOpenVault.arrNamePath(cnt).StartsWith(strRootNodeName & "\") Then
-                                        strRelName = strRelName.Replace(strRootNodeName & "\", "")
+                                        strRelName = strRelName.Substring(strRootNodeName.Length + 1)
                                     End If
                                 Else
                                     strRelID = strRelID & "," & IO.Path.GetFileName(objOpenVault.arrIDPath(cnt))
                                     If objOpenVault.arrNamePath(cnt).StartsWith(strRootNodeName & "\") Then
-                                        strRelName = strRelName & ";" & CStr(objOpenVault.arrNamePath(cnt)).Replace(strRootNodeName & "\", "")
+                                        strRelName = strRelName & ";" & CStr(objOpenVault.arrNamePath(cnt)).Substring(strRootNodeName.Length + 1)
                                     Else
                                         strRelName = strRelName & ";" & objOpenVault.arrNamePath(cnt)
                                     End If
