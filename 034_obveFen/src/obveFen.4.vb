@@ -450,7 +450,7 @@ Partial Public Class obveFen
 
                 ' Drops the root node prefix so the stored path starts below it.
                 If Filename.StartsWith(openVaultMainNodeName & "\") Then
-                    Filename = Filename.Replace(openVaultMainNodeName & "\", "")
+                    Filename = Filename.Substring(openVaultMainNodeName.Length + 1)
                 End If
                 ' Keeps only the text after the first ">".
                 If Filename.Contains(">") Then
