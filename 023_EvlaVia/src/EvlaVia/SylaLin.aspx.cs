@@ -793,7 +793,7 @@ namespace EvlaVia
                 paramtype.Add(System.Data.SqlDbType.Char);
                 paramlength.Add(10);
                 mylist.Add("HASHCODEB");
-                string _fileEXt = Path.GetExtension(Path.GetExtension(FilePath));
+                string _fileEXt = Path.GetExtension(Path.GetExtension(FilePath)).ToUpper();
                 byte[] HashCodeB;
                 if (_fileEXt == ".MSG" || _fileEXt == ".EML")
                 {
