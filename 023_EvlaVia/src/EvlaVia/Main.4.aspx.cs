@@ -860,6 +860,8 @@ namespace EvlaVia
             string ret = "";
             try
             {
+                Common.CheckUserLogin(false);
+
                 if (status == "CREATE")
                 {
                     objsql = new clsSQLDBOperation(Common.GetConnStr());
