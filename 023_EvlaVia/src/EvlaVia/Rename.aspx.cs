@@ -178,7 +178,7 @@ namespace EvlaVia
                             if ((objSQLDB.cmdExecuteScalar("SELECT COUNT(*) FROM FOLDERSTRUCTURE WHERE FOLDERHEADER='" + FOLDID.Replace("'", "''") + "' AND UPPER(FOLDERNAME) ='" + NewName.Replace("'", "''").ToUpper(Common.getculture()) + "' AND " +
                                 "(FOLDERDELETEFLAG ='N' OR FOLDERDELETEFLAG='Z') AND FOLDERID <> '" + ID.Replace("'", "''") + "'", false)).ToString() == "0")
                             {
-                                objSQLDB.cmdExecuteNonQuery("UPDATE FOLDERSTRUCTURE SET FOLDERNAME ='" + NewName.Replace("'", "''") + "',FOLDERACCESSEDDATE =GETDATE() WHERE FOLDERID='" + FID.Replace("'", "''") + "'", null, null, null, null);
+                                objSQLDB.cmdExecuteNonQuery("UPDATE FOLDERSTRUCTURE SET FOLDERNAME =N'" + NewName.Replace("'", "''") + "',FOLDERACCESSEDDATE =GETDATE() WHERE FOLDERID='" + FID.Replace("'", "''") + "'", null, null, null, null);
                                 Common.AddEvent(FID, AuditEvent.Renamed, string.Format(Resources.Resource.AuditRemarks_FromTo, FNAME, NewName), AuditAccess.Access, 2);
                                 // The grid cache in session holds row names. It is patched only
                                 // when the rename started from the grid, so the grid shows the new
@@ -214,7 +214,7 @@ namespace EvlaVia
                             // case-only rename of the same file pass.
                             if ((objSQLDB.cmdExecuteScalar("SELECT COUNT(*) FROM CONTAINER WHERE FOLDERID='" + FOLDID.ToString().Replace("'", "''") + "' AND UPPER(FILENAME) ='" + NewName.Replace("'", "''").ToUpper(Common.getculture()) + "' AND FILEDELETEFLAG ='N' AND FILEID<>'" + ID.Replace("'", "''") + "'", false)).ToString() == "0")
                             {
-                                objSQLDB.cmdExecuteNonQuery("UPDATE CONTAINER SET FILENAME ='" + NewName.Replace("'", "''").Trim() + "',FILEACCESSEDDATE =GETDATE() WHERE FILEID='" + ID.Replace("'", "''") + "'", null, null, null, null);
+                                objSQLDB.cmdExecuteNonQuery("UPDATE CONTAINER SET FILENAME =N'" + NewName.Replace("'", "''").Trim() + "',FILEACCESSEDDATE =GETDATE() WHERE FILEID='" + ID.Replace("'", "''") + "'", null, null, null, null);
                                 Common.AddEvent(FID, AuditEvent.Renamed, string.Format(Resources.Resource.AuditRemarks_FromTo, FNAME, NewName), AuditAccess.Access, 2);
                                 // Only file renames update the recently-accessed list.
                                 Common.UpdateRecentAccessed(FID);
@@ -239,7 +239,7 @@ namespace EvlaVia
                     }
                     else if ((objSQLDB.cmdExecuteScalar("SELECT COUNT(*) FROM FOLDERSTRUCTURE WHERE FOLDERHEADER IS NULL AND FOLDERID<>'" + FID.Replace("'", "''") + "' AND UPPER (FOLDERNAME)='" + NewName.Replace("'", "''").ToUpper(Common.getculture()).Trim() + "'", false)).ToString() == "0")
                     {
-                        objSQLDB.cmdExecuteNonQuery("UPDATE FOLDERSTRUCTURE SET FOLDERNAME ='" + NewName.Replace("'", "''").Trim() + "',FOLDERACCESSEDDATE =GETDATE() WHERE FOLDERID='" + FID.Replace("'", "''") + "'", null, null, null, null);
+                        objSQLDB.cmdExecuteNonQuery("UPDATE FOLDERSTRUCTURE SET FOLDERNAME =N'" + NewName.Replace("'", "''").Trim() + "',FOLDERACCESSEDDATE =GETDATE() WHERE FOLDERID='" + FID.Replace("'", "''") + "'", null, null, null, null);
                         Common.AddEvent(FID, AuditEvent.Renamed, string.Format(Resources.Resource.AuditRemarks_FromTo, FNAME, NewName), AuditAccess.Access, 2);
                         if (blnclickongrid)
                         {
