@@ -411,7 +411,7 @@ Partial Public Class ProfileProperty
 
                 If blnRename = True Then
                     Dim strImgRename As String
-                    strImgRename = "UPDATE CONTAINER SET FILENAME='" & Replace(strMappedFileName, "'", "''") & "' WHERE FILEID='" & Path.GetFileName(strFlFldrId) & "'"
+                    strImgRename = "UPDATE CONTAINER SET FILENAME=N'" & Replace(strMappedFileName, "'", "''") & "' WHERE FILEID='" & Path.GetFileName(strFlFldrId) & "'"
                     ObjDB.cmdExecuteNonQuery(strImgRename, Nothing, Nothing, Nothing, Nothing)
                 End If
 
@@ -426,7 +426,7 @@ Partial Public Class ProfileProperty
                 End If
                 If blnRename = True Then
                     Dim strImgRename As String
-                    strImgRename = "UPDATE FOLDERSTRUCTURE SET FOLDERNAME='" & Replace(strMappedFileName, "'", "''") & "' WHERE FOLDERID='" & Path.GetFileName(strFlFldrId) & "'"
+                    strImgRename = "UPDATE FOLDERSTRUCTURE SET FOLDERNAME=N'" & Replace(strMappedFileName, "'", "''") & "' WHERE FOLDERID='" & Path.GetFileName(strFlFldrId) & "'"
                     ObjDB.cmdExecuteNonQuery(strImgRename, Nothing, Nothing, Nothing, Nothing)
                 End If
                 If blnImgNameChanged = True Then
