@@ -364,7 +364,7 @@ Partial Public Class frmgdpict_scanner
                                         trvLocation.Columns.Item(1).OptionsColumn.AllowEdit = False
                                         trvLocation.Columns.Item(0).OptionsColumn.AllowEdit = False
                                         trvLocation.OptionsSelection.InvertSelection = True
-                                        objdb.cmdExecuteNonQuery("UPDATE FOLDERSTRUCTURE SET FOLDERNAME ='" & Trim(strdispname.Replace("'", "''")) & "', FOLDERACCESSEDDATE ='" & Format(GetServerDateTime(), "MM-dd-yyyy hh:mm:ss") & "' WHERE FOLDERID='" & tempnode.GetDisplayText(1).ToString().Replace("'", "''") & "'", Nothing, Nothing, Nothing, Nothing)
+                                        objdb.cmdExecuteNonQuery("UPDATE FOLDERSTRUCTURE SET FOLDERNAME =N'" & Trim(strdispname.Replace("'", "''")) & "', FOLDERACCESSEDDATE ='" & Format(GetServerDateTime(), "MM-dd-yyyy hh:mm:ss") & "' WHERE FOLDERID='" & tempnode.GetDisplayText(1).ToString().Replace("'", "''") & "'", Nothing, Nothing, Nothing, Nothing)
                                         ' The audit remark records the old and new names. It runs
                                         ' after the UPDATE, so an UPDATE that throws leaves no
                                         ' audit entry.
@@ -394,7 +394,7 @@ Partial Public Class frmgdpict_scanner
                                             trvLocation.OptionsBehavior.Editable = True
                                             Exit Sub
                                         Else
-                                            objdb.cmdExecuteNonQuery("UPDATE FOLDERSTRUCTURE SET FOLDERNAME ='" & Trim(strdispname.Replace("'", "''")) & "', FOLDERACCESSEDDATE ='" & Format(GetServerDateTime(), "MM-dd-yyyy hh:mm:ss") & "'  WHERE FOLDERID='" & IO.Path.GetFileName(tempnode.GetDisplayText(1)).Replace("'", "''") & "'", Nothing, Nothing, Nothing, Nothing)
+                                            objdb.cmdExecuteNonQuery("UPDATE FOLDERSTRUCTURE SET FOLDERNAME =N'" & Trim(strdispname.Replace("'", "''")) & "', FOLDERACCESSEDDATE ='" & Format(GetServerDateTime(), "MM-dd-yyyy hh:mm:ss") & "'  WHERE FOLDERID='" & IO.Path.GetFileName(tempnode.GetDisplayText(1)).Replace("'", "''") & "'", Nothing, Nothing, Nothing, Nothing)
                                             AddEvent(IO.Path.GetFileName(tempnode.GetDisplayText(1)), AuditEvent.Rename, String.Format(My.Resources.AuditRemarks_FromTo, Trim(strOldObjName), Trim(strdispname.Replace("'", "''"))), DVImport.MainModule.AuditAccess.Administrator, 2)
                                         End If
                                         blnRename_trvFillingLoc = False
