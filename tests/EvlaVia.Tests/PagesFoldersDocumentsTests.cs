@@ -125,5 +125,16 @@ namespace EvlaVia.Tests
             Assert.Equal("offer", Sql("SELECT SEARCHTEXT FROM SAVESEARCH WHERE SSNO = '" + ssno + "'"));
             Assert.Contains("data-key=\"" + ssno + "#", Main("", "SearchTreeSS"));
         }
+
+        // issue 132: a mail file with a lower-case extension is hashed on its message id, so the same message saved
+        // twice with other bytes gives the same hash (the duplicate check compares it)
+        [Fact]
+        public void TwoCopiesOfAMailWithALowerCaseExtensionGetTheSameHash()
+        {
+            const string head = "Message-ID: <m1321@example.org>\r\nFrom: a@example.org\r\nTo: b@example.org\r\nSubject: Hello\r\n";
+            string first = Upload("UploadFile.aspx?FolderID=FD00000001", "mail1321.eml", head + "Date: Mon, 1 Jun 2026 10:00:00 +0000\r\n\r\nHi"),
+                second = Upload("UploadFile.aspx?FolderID=FD00000001", "copy1321.eml", head + "Date: Tue, 2 Jun 2026 10:00:00 +0000\r\n\r\nHi");
+            Assert.Equal(1, (int)Sql("SELECT COUNT(DISTINCT HASHCODEB) FROM CONTAINER WHERE FILEID IN ('" + first + "', '" + second + "')"));
+        }
     }
 }
