@@ -38,5 +38,20 @@ namespace EvlaVia.Tests
             Post(page, start, new Dictionary<string, string> { { "__EVENTARGUMENT", "COMMIT" }, { "rdlstDocs", "0" } });
             Assert.Equal("FL00000964,FL00000965", Sql("SELECT DOCIDS FROM WFINSTANCEMASTER WHERE WFID = 'WF00000964'"));
         }
+
+        // issue 132: started with one instance per document, each instance logs its own document's name
+        [Fact]
+        public void OneInstancePerDocumentLogsEachDocumentsOwnName()
+        {
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00001321', 'claim1321.txt', '', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x74657874, 'N'), ('FL00001322', 'claim1322.txt', '', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x74657874, 'N')");
+            Sql("INSERT INTO WFMASTER (WFID, WFNAME, WFDESC, CREATEDBY, MANAGERS, WATCHERS) VALUES ('WF00001321', 'Claims 1321', '', 'UR0001', 'UR0001', '')");
+            Sql("INSERT INTO WFSTEPS (STEPID, WFID, ORDERNO, STEPNAME, STEPINSTRUCTIONS, PARTICIPANTS, DUEBY, REFDOCIDS) VALUES ('ST00001321', 'WF00001321', 1, 'Check', '', 'UR0001', 2, '')");
+            LoginToExplorer();
+            const string page = "WFInitiate.aspx?WFID=WF00001321&DOCID=FL00001321";
+            string start = Post(page, Get(page), "__EVENTARGUMENT", @"AddDocs::FL00001322::claim1322.txt::images\Folder\txt.png");
+            Post(page, start, new Dictionary<string, string> { { "__EVENTARGUMENT", "COMMIT" }, { "rdlstDocs", "1" } });
+            Assert.Equal("claim1321.txt", Sql("SELECT DOCNAMES FROM WFINSTANCEMASTER_LOG WHERE WFID = 'WF00001321' AND DOCIDS = 'FL00001321'"));
+            Assert.Equal("claim1322.txt", Sql("SELECT DOCNAMES FROM WFINSTANCEMASTER_LOG WHERE WFID = 'WF00001321' AND DOCIDS = 'FL00001322'"));
+        }
     }
 }
