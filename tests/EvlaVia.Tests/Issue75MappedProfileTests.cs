@@ -33,5 +33,25 @@ namespace EvlaVia.Tests
             Assert.Equal("FD00000783", Sql("SELECT FOLDERID FROM CONTAINER WHERE FILEID = 'FL00000781'"));
             Assert.Equal("1", Sql("SELECT COUNT(*) FROM FOLDERSTRUCTURE WHERE FOLDERNAME = 'Acme'").ToString());
         }
+
+        // issue 132: a folder's profile whose mapping writes the notes, saved on a folder with notes: the new note is put
+        // above the earlier ones, which are kept.
+        [Fact]
+        public void MappedNotesKeepAFoldersEarlierNotes()
+        {
+            Sql("INSERT INTO PROFILE (PROFILEID, PROFILENAME, PROFILEDESC) VALUES ('PF1321', 'Minutes', 'Minutes')");
+            Sql("INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE) VALUES ('PR1321', 'Topic1321', 'Text')");
+            Sql("INSERT INTO PROFILEPROPERTIES (PROFILEID, PROPERTYID, ORDERNO, SEQUENCE) VALUES ('PF1321', 'PR1321', 1, 1)");
+            Sql("INSERT INTO PROFILEPROPMAPPING (MAPID, PROFILEID, MAPPEDTO, FORMAT, FORMATNAME, LOCKED) VALUES (1321, 'PF1321', 'FLNOTE', 'PR1321', '<<Topic1321>>', 1)");
+            Sql("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, OWNERID, ICONID, FOLDERDELETEFLAG, NOTES, PROFID) VALUES ('FD00001321', 'Board', 'FD00000001', 'UR0001', 1, 'N', 'Earlier note', 'PF0782')");
+            LoginToExplorer();
+            const string url = "ViewProfile.aspx?FID=FD00001321";
+            string form = Post(url, Get(url), "PnlProfile_BtnEditProfile.x", "1", "PnlProfile_BtnEditProfile.y", "1");
+            form = Post(url, form, "__EVENTTARGET", "DDLProfiles", "DDLProfiles", "PF1321");
+            Post(url, form, "DDLProfiles", "PF1321", "GrdEditProfileProps$ctl01$TxtPropValue", "Budget", "PnlProfile_BtnSaveProfile.x", "1", "PnlProfile_BtnSaveProfile.y", "1");
+            string notes = (string)Sql("SELECT NOTES FROM FOLDERSTRUCTURE WHERE FOLDERID = 'FD00001321'");
+            Assert.Contains("Budget", notes);
+            Assert.Contains("Earlier note", notes);
+        }
     }
 }
