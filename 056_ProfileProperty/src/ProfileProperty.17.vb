@@ -121,7 +121,7 @@ Partial Public Class ProfileProperty
                                                 If dtresult.Columns(0).DataType = System.Type.GetType("System.String") Then
                                                     strquery1 = strColnm + "= " + "'" + selrows_1(0)("PROPERTYVALUE").ToString().Replace("'", "''") + "'"
                                                 ElseIf dtresult.Columns(0).DataType = System.Type.GetType("System.DateTime") Then
-                                                    strquery1 = strColnm + "= " + "#" + selrows_1(0)("PROPERTYVALUE").ToString() + "#"
+                                                    strquery1 = strColnm + "= " + "#" + Convert.ToDateTime(selrows_1(0)("PROPERTYVALUE")).ToString(System.Globalization.CultureInfo.InvariantCulture) + "#"
                                                 Else
                                                     strquery1 = strColnm + "=" + selrows_1(0)("PROPERTYVALUE").ToString().Replace("'", "''")
                                                 End If
@@ -240,7 +240,7 @@ Partial Public Class ProfileProperty
                                                 If dtresult.Columns(i).DataType = System.Type.GetType("System.String") Then
                                                     strquery1 = strColnm + "= " + "'" + selrows_1(0)("PROPERTYVALUE").ToString().Replace("'", "''") + "'"
                                                 ElseIf dtresult.Columns(i).DataType = System.Type.GetType("System.DateTime") Then
-                                                    strquery1 = strColnm + "= " + "#" + selrows_1(0)("PROPERTYVALUE").ToString() + "#"
+                                                    strquery1 = strColnm + "= " + "#" + Convert.ToDateTime(selrows_1(0)("PROPERTYVALUE")).ToString(System.Globalization.CultureInfo.InvariantCulture) + "#"
                                                 Else
                                                     strquery1 = strColnm + "= " + selrows_1(0)("PROPERTYVALUE").ToString().Replace("'", "''")
                                                 End If
@@ -289,7 +289,7 @@ Partial Public Class ProfileProperty
                                                 End If
                                             End If
 
-                                            If strpropid <> arrPropIDs(0).ToString() Then
+                                            If strpropid <> arrPropIDs(i).ToString() Then
                                                 FillDependProVal_LIVE(arrPropIDs(i).ToString(), selrows_1(0)("PROPERTYVALUE").ToString(), arrpropfilled_live, dtprop)
                                             End If
                                             arrpropfilled_live.Add(arrPropIDs(i))
