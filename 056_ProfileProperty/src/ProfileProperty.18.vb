@@ -196,7 +196,7 @@ Partial Public Class ProfileProperty
                                             arrpropfilled.Add(arrp(i))
                                         Else
                                             arr_row(0)("PROPERTYVALUE") = ""
-                                            If STRPROPID <> arrp(0).ToString() Then
+                                            If STRPROPID <> arrp(i).ToString() Then
                                                 FillDepenPropVal(arrp(i).ToString(), "", arrpropfilled)
                                             End If
                                             arrpropfilled.Add(arrp(i))
