@@ -64,14 +64,15 @@ namespace RESTMelranex
                         fields.Add("FNAME"); values.Add(dtdTemplate.Rows[i]["FILEFOLDERNAME"]); FieldType.Add(1); returnvalues.Add(SqlDbType.NVarChar); FieldSize.Add(255);
                         fields.Add("FDESC");
                         values.Add(dtdTemplate.Rows[i]["FOLDERDESC"]); FieldType.Add(1); returnvalues.Add(SqlDbType.NVarChar); FieldSize.Add(500);
-                        // The template content goes to the temp folder under the template's own
-                        // name and is read back from there. Two template files with the same name
-                        // overwrite each other's temp copy. FILECONTENT must hold a byte array, or
+                        // The template content goes to a temp file of its own (a unique prefix
+                        // before the template's name) and is read back from there; the file is
+                        // deleted once the thumbnail is made. FILECONTENT must hold a byte array, or
                         // the cast throws and the rest of this level is skipped.
-                        System.IO.File.WriteAllBytes(System.IO.Path.GetTempPath() + dtdTemplate.Rows[i]["FILEFOLDERNAME"].ToString(), (byte[])dtdTemplate.Rows[i]["FILECONTENT"]);
-                        System.IO.File.SetAttributes(System.IO.Path.GetTempPath() + dtdTemplate.Rows[i]["FILEFOLDERNAME"], System.IO.FileAttributes.Normal);
+                        string strTempFile = System.IO.Path.GetTempPath() + Guid.NewGuid().ToString("N") + "_" + dtdTemplate.Rows[i]["FILEFOLDERNAME"].ToString();
+                        System.IO.File.WriteAllBytes(strTempFile, (byte[])dtdTemplate.Rows[i]["FILECONTENT"]);
+                        System.IO.File.SetAttributes(strTempFile, System.IO.FileAttributes.Normal);
                         byte[] bytFileContent = null;
-                        bytFileContent = EvlaVia.Common.GetBytesFromFile(System.IO.Path.GetTempPath() + dtdTemplate.Rows[i]["FILEFOLDERNAME"].ToString());
+                        bytFileContent = EvlaVia.Common.GetBytesFromFile(strTempFile);
                         // DOCUMENT's size entry is the actual byte count, or 0 when reading back
                         // gave null.
                         fields.Add("DOCUMENT"); values.Add(bytFileContent); FieldType.Add(1); returnvalues.Add(SqlDbType.VarBinary); long _CONTENTBYTELength = 0;
@@ -91,7 +92,8 @@ namespace RESTMelranex
                         fields.Add("THUMBNAIL"); Double ThumbnailLength = 0; int? Page = 0;
                         // The thumbnail is rendered at 170 by 220. Page is passed by ref and then
                         // supplies PAGECOUNT; a null Page is sent as DBNull.
-                        byte[] bytThumb = EvlaVia.Common.CreateThumbnailNew(System.IO.Path.GetTempPath() + dtdTemplate.Rows[i]["FILEFOLDERNAME"].ToString(), 170, 220, ref Page, 1);
+                        byte[] bytThumb = EvlaVia.Common.CreateThumbnailNew(strTempFile, 170, 220, ref Page, 1);
+                        System.IO.File.Delete(strTempFile);
                         if (bytThumb != null)
                         {
                             values.Add(bytThumb);
@@ -654,9 +656,8 @@ namespace RESTMelranex
             }
             catch (Exception ex)
             {
-                // The error is reported and not rethrown, so callers are not told that a template
-                // level failed.
-                EvlaVia.Common.Error_Display(ex);
+                // The error goes on to the caller, which answers the request with it.
+                throw;
             }
         }
     }
