@@ -65,5 +65,21 @@ namespace EvlaVia.Tests
             Assert.Contains("\"uploaded\":[{\"isValid\":true", http.PostAsync(site.Url + url, post).Result.Content.ReadAsStringAsync().Result);
             Assert.Contains("images/Flags/-1.png", Get("VersionViewer.aspx?FID=" + id));
         }
+
+        [Fact]
+        public void SearchOptionsListTheStandardColumnsTheUserHasNotSaved()
+        {
+            // saved: 11 of the 13 standard columns and every index; the two others are offered unassigned
+            for (int n = 1; n <= 11; n++)
+                Sql("INSERT INTO FOLDERSETTING (FOLDERID, PROPERTYID, ORDERID, USERID) VALUES ('FD99999999', 'DC" + n.ToString("0000") + "', " + n + ", 'UR0001')");
+            Sql("INSERT INTO FOLDERSETTING (FOLDERID, PROPERTYID, ORDERID, USERID) SELECT 'FD99999999', PROPERTYID, 20, 'UR0001' FROM PROPERTIES WHERE PROPERTYID LIKE 'PR%'");
+            try
+            {
+                string options = Get("Options.aspx");
+                Assert.Contains("data-key=\"DC0011\"", options);
+                Assert.Contains("data-key=\"DC0013\"", options);
+            }
+            finally { Sql("DELETE FROM FOLDERSETTING WHERE FOLDERID = 'FD99999999' AND USERID = 'UR0001'"); }
+        }
     }
 }
