@@ -39,6 +39,21 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void ANewGroupKeepsItsRightsWhenTheFirstListedUserIsReadOnly()
+        {
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR0132', 'AAREADER', PASSWARD, '1', 1, 1, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            try
+            {
+                Login();
+                const string page = "NewGroup.aspx?ACTIONTYPE=1&GROUPID=0";
+                Post(page, Get(page), "__EVENTARGUMENT", "SAVE", "txtName", "Editors132", "mnuDefaultSecurity$ITC0$chkGroup0", "mnuDefaultSecurity$ITC0$chkGroup0");
+                Assert.Equal("False", Sql("SELECT READONLYGROUP FROM GROUPMASTER WHERE GROUPNAME = 'Editors132'")?.ToString());
+                Assert.StartsWith("Y", Sql("SELECT GROUPRIGHT FROM GROUPMASTER WHERE GROUPNAME = 'Editors132'").ToString());
+            }
+            finally { Sql("DELETE FROM USERMASTER WHERE USERID = 'UR0132'"); }
+        }
+
+        [Fact]
         public void TheAuditTrailListsItsUsersAndShowsARecordedEventUnderItsFolder()
         {
             Sql("INSERT INTO AUDITEVENT (FILEID, USERID, EVENT, EVENTTIME, REMARKS) VALUES ('FL00000001', 'UR0001', 6, GETDATE(), 'renamed for the audit test')");
