@@ -63,6 +63,28 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void EachTemplateSubfolderGetsItsOwnSecurity()
+        {
+            foreach (string sql in new[] {
+                "INSERT INTO PROFILE (PROFILEID, PROFILENAME, PROFILEDESC) VALUES ('PF0133', 'Site', 'Sites')",
+                "INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE, PROPERTYDESC) VALUES ('PR0133', 'Area', 'Text', 'Area')",
+                "INSERT INTO PROFILEPROPERTIES (PROFILEID, PROPERTYID, ORDERNO, REQUIREDFIELD, SEQUENCE) VALUES ('PF0133', 'PR0133', 1, 0, 1)",
+                "INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG, PROFID) VALUES ('FD00000132', 'Sites', NULL, GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N', 'PF0133')",
+                "INSERT INTO FOLDERTEMPLATEMASTER (TEMPLATEID, TEMPLATENAME) VALUES ('FT00000132', 'Site')",
+                "INSERT INTO FOLDERTEMPLATESTRUCTURE (FILEFOLDERID, FTID, FOLDERHEADER, FILEFOLDERNAME, FOLDERDESC, ICONID) VALUES ('FS00000132', 'FT00000132', NULL, 'Site', 'A site', 1)",
+                "INSERT INTO FOLDERTEMPLATESTRUCTURE (FILEFOLDERID, FTID, FOLDERHEADER, FILEFOLDERNAME, FOLDERDESC, ICONID, SECURITYID) VALUES ('FS00000133', 'FT00000132', 'FS00000132', 'Plans', 'Its plans', 1, 'SE00090133')",
+                "INSERT INTO FOLDERTEMPLATESTRUCTURE (FILEFOLDERID, FTID, FOLDERHEADER, FILEFOLDERNAME, FOLDERDESC, ICONID, SECURITYID) VALUES ('FS00000134', 'FT00000132', 'FS00000132', 'Permits', 'Its permits', 1, 'SE00090134')" })
+                Sql(sql);
+            var http = Session("ADMIN");
+            const string url = "NewFolder.aspx?PID=FD00000132";
+            Assert.Contains("update_folder();", Post(http, url, http.GetStringAsync(site.Url + url).Result, new Dictionary<string, string> { { "__EVENTARGUMENT", "PerformSave##1" },
+                { "txtName", "Harbour" }, { "txtDesc", "Harbour" }, { "txtNotes", "" }, { "rdType", "1" }, { "cmbTemplate", "FT00000132" }, { "cmbProfile", "PF0132" } }));
+            object harbour = Sql("SELECT FOLDERID FROM FOLDERSTRUCTURE WHERE FOLDERNAME = 'Harbour' AND FOLDERHEADER = 'FD00000132'");
+            Assert.Equal("SE00090133", Sql("SELECT SECURITYID FROM FOLDERSTRUCTURE WHERE FOLDERNAME = 'Plans' AND FOLDERHEADER = '" + harbour + "'"));
+            Assert.Equal("SE00090134", Sql("SELECT SECURITYID FROM FOLDERSTRUCTURE WHERE FOLDERNAME = 'Permits' AND FOLDERHEADER = '" + harbour + "'"));
+        }
+
+        [Fact]
         public void TheEmailJobListShowsJobsAndLogAndAUserTheJobNamesDeletesIt()
         {
             Sql("INSERT INTO EMAILJOBCONFIGURATION (JOBID, JOBNAME, USERGROUPIDS) VALUES (7, 'Weekly offers', 'UR0001,')");
