@@ -316,21 +316,23 @@ namespace EvlaVia
         {
             try
             {
-                var userPrincipal = new UserPrincipal(new PrincipalContext(ContextType.Domain, domain, ouName));
+                using var ctx = new PrincipalContext(ContextType.Domain, domain, ouName);
+                using var userPrincipal = new UserPrincipal(ctx);
 
                 // searchUser is set when a specific user is searched in the OU
                 if (!string.IsNullOrEmpty(searchUser)) {
                     userPrincipal.SamAccountName = $"*{searchUser}*";
                 }
                 
-                var searcher = new PrincipalSearcher(userPrincipal);
+                using var searcher = new PrincipalSearcher(userPrincipal);
 
                 dtUserListing = new DataTable();
                 dtUserListing.Columns.Add("USERNAME");
                 dtUserListing.Columns.Add("FULLNAME");
                 dtUserListing.Columns.Add("EMAILADDRESS");
 
-                foreach (var result in searcher.FindAll())
+                using var results = searcher.FindAll();
+                foreach (var result in results)
                 {
                     DataRow row = dtUserListing.NewRow();
 
@@ -340,6 +342,7 @@ namespace EvlaVia
                     row["USERNAME"] = ouResult.Properties["SAMAccountName"].Value;
                     row["FULLNAME"] = ouResult.Properties["CN"].Value;
                     row["EMAILADDRESS"] = ouResult.Properties["MAIL"].Value;
+                    result.Dispose();
 
 
                     dtUserListing.Rows.Add(row);
