@@ -502,7 +502,7 @@ namespace EvlaVia
             {
                 using (PrincipalContext pc = new PrincipalContext(ContextType.Domain, domain ,ouName))
                 {
-                    UserPrincipal userPrincipal = new UserPrincipal(pc);
+                    using UserPrincipal userPrincipal = new UserPrincipal(pc);
 
                     if (!string.IsNullOrEmpty(searchUser))
                     {
@@ -510,7 +510,7 @@ namespace EvlaVia
                         userPrincipal.SamAccountName = "*" + searchUser + "*";
                     }
 
-                    PrincipalSearcher pcs = new PrincipalSearcher(userPrincipal);
+                    using PrincipalSearcher pcs = new PrincipalSearcher(userPrincipal);
 
                     dtUserListing = new DataTable();
 
@@ -522,7 +522,8 @@ namespace EvlaVia
 
                     DirectoryEntry userEntryPS0 = new DirectoryEntry();
 
-                    foreach (Principal result in pcs.FindAll())
+                    using PrincipalSearchResult<Principal> results = pcs.FindAll();
+                    foreach (Principal result in results)
                     {
                         drNard = dtUserListing.NewRow();
                         userEntryPS0 = (DirectoryEntry)result.GetUnderlyingObject();
@@ -531,6 +532,7 @@ namespace EvlaVia
                         drNard["USERNAME"] = userEntryPS0.Properties["SAMAccountName"].Value;
                         drNard["FULLNAME"] = userEntryPS0.Properties["CN"].Value;
                         drNard["EMAILADDRESS"] = userEntryPS0.Properties["MAIL"].Value;
+                        result.Dispose();
 
                         dtUserListing.Rows.Add(drNard);
                     }
