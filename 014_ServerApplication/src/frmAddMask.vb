@@ -91,9 +91,9 @@ Public Class frmAddMask
                 ' Quotes are doubled so the name stays inside the SQL string literal.
                 i = objDB.cmdExecuteScalar("SELECT COUNT(MASKNAME ) FROM MASK WHERE MASKNAME='" & txtMaskName.Text.Trim.Replace("'", "''") & "'", False)
             Else
-                ' When editing, the mask's own row is excluded and only names of the same MASKTYPE
-                ' count as duplicates.
-                i = objDB.cmdExecuteScalar("SELECT COUNT(MASKNAME ) FROM MASK WHERE MASKNAME='" & txtMaskName.Text.Trim.Replace("'", "''") & "' AND MASKID<>'" & dredit("MASKID").ToString.Replace("'", "''") & "' AND MASKTYPE='" & dredit("MASKTYPE").ToString.Replace("'", "''") & "'", False)
+                ' When editing, the mask's own row is excluded and only names of type RegEx, the type
+                ' the save stores, count as duplicates.
+                i = objDB.cmdExecuteScalar("SELECT COUNT(MASKNAME ) FROM MASK WHERE MASKNAME='" & txtMaskName.Text.Trim.Replace("'", "''") & "' AND MASKID<>'" & dredit("MASKID").ToString.Replace("'", "''") & "' AND MASKTYPE='RegEx'", False)
             End If
 
             If i > 0 Then
