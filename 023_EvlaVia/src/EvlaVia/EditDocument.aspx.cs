@@ -78,10 +78,7 @@ namespace EvlaVia
 
             try
             {
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLoginMain(); 
-                }
+                Common.CheckUserLoginMain();
 
                 if (!IsPostBack)
                 {
