@@ -245,6 +245,7 @@ namespace EvlaVia
                 }
                 else
                 {
+                    dsSaveSearch = new Classes.Search().CreateSaveSearch();
                     this.FillDSSaveSearch();
                     Session["DSSAVESEARCH"] = dsSaveSearch;
                     ScriptManager.RegisterClientScriptBlock(btnRefineSave, this.GetType(), "", "window.parent.ShowSaveSearch('" + SID + "#0')", true);
