@@ -132,6 +132,21 @@ namespace EvlaVia.Tests
             return http.PostAsync(site.Url + "FileUpload.ashx", content).Result.Content.ReadAsStringAsync().Result.Trim();
         }
 
+        [Fact]
+        public void AFileNameTemplateSavedAsLockedStaysLocked()
+        {
+            Sql("INSERT INTO PROFILE (PROFILEID, PROFILENAME, PROFILEDESC) VALUES ('PF0132', 'Lease132', 'Leases')");
+            Sql("INSERT INTO PROFILEPROPERTIES (PROFILEID, PROPERTYID, ORDERNO, REQUIREDFIELD, SEQUENCE) VALUES ('PF0132', 'PR0091', 1, 0, 1)");
+            Sql("INSERT INTO PROFILEPROPMAPPING (MAPID, PROFILEID, MAPPEDTO, FORMAT, FORMATNAME, LOCKED) VALUES (1323, 'PF0132', 'FLNAME', 'Lease', 'Lease', 1)");
+            Get("AddProfile.aspx?ID=PF0132");   // the profile's page keeps its templates for the template window
+            const string url = "PropFlnmMapping.aspx?ID=PF0132";
+            string form = Get(url);
+            Assert.Matches("name=\"chkFlnm\"[^>]*checked", form);
+            // saved as shown, the template opens locked again
+            Post(url, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SAVE_PROFILEMAPPING" }, { "memoflnm", "Lease" }, { "chkFlnm", "chkFlnm" } });
+            Assert.Matches("name=\"chkFlnm\"[^>]*checked", Get(url));
+        }
+
         static string Hidden(string html, string id) { var m = Regex.Match(html, "id=\"" + id + "\" name=\"" + id + "\" value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
 
         [Fact]
