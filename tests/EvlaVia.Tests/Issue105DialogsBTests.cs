@@ -79,6 +79,26 @@ namespace EvlaVia.Tests
             Assert.Equal("Belgium,Netherlands,2", Sql("SELECT MIN(V.PROPERTYVALUE) + ',' + MAX(V.PROPERTYVALUE) + ',' + CAST(COUNT(*) AS VARCHAR(5)) FROM PROPERTYVALUE V JOIN PROPERTIES P ON P.PROPERTYID = V.PROPERTYID WHERE P.PROPERTYNAME = 'Country105'"));
         }
 
+        /// <summary>PropFromFile opened, the CSV file uploaded with the form and its columns listed; the page.</summary>
+        string ColumnsOf(string name, string csv)
+        {
+            string from = Get("PropFromFile.aspx");
+            var form = new MultipartFormDataContent();
+            foreach (var f in new[] { "__VIEWSTATE", "HiddenField", "__EVENTTARGET", "__EVENTARGUMENT" }) form.Add(new StringContent(Field(from, f)), f);
+            form.Add(new ByteArrayContent(Encoding.UTF8.GetBytes(csv)), "DocumentsUploadControl", name);
+            string uploaded = http.PostAsync(site.Url + "PropFromFile.aspx", form).Result.Content.ReadAsStringAsync().Result;
+            string[] data = Regex.Unescape(Regex.Match(uploaded, "\"callbackData\":\"([^\"]*)\"").Groups[1].Value).Split('\u2660');
+            return Post("PropFromFile.aspx", uploaded, "__EVENTARGUMENT", "FILLCOLUMNS\u2660" + data[0] + "\u2660" + data[2]);
+        }
+
+        [Fact]
+        public void PropFromFileOpenedAgainListsTheColumnsOfTheNewFile()
+        {
+            LoginToExplorer();
+            Assert.Contains("<option value=\"Country\">", ColumnsOf("countries132.csv", "Code,Country\nNL,Netherlands\n"));
+            Assert.Contains("<option value=\"Colour\">", ColumnsOf("colours132.csv", "Code,Colour\nR,Red\n"));
+        }
+
         [Fact]
         public void TheAddressBooksNewAndEditKeepTheEntryAndListItAgain()
         {
