@@ -21,5 +21,17 @@ namespace EvlaVia.Tests
             Assert.Matches("<td[^>]*>deed80a.txt</td>", results);
             Assert.DoesNotMatch("<td[^>]*>memo80a.txt</td>", results);
         }
+
+        [Fact]
+        public void RefinedCriteriaAreTheOnesSaved()
+        {
+            LoginToExplorer();
+            Post("ProfileSearch.aspx", Get("ProfileSearch.aspx"), "cell0_1$txtContPropVal", "harbour132", "cell3_1$cmbFlag", "-1", "cmbProfile", "PF-999", "btnsearch", "Search");
+            // Refine search: the word changed, Save refined criteria, then Save search under a name
+            const string refine = "ProfileSearch.aspx?SID=R";
+            Post(refine, Get(refine), "cell0_1$txtContPropVal", "quay132", "cell3_1$cmbFlag", "-1", "cmbProfile", "PF-999", "btnSaveRefinedCriteria", "Save refined criteria");
+            Post("SaveSearch.aspx", Get("SaveSearch.aspx"), "txtSSName", "Quay132", "rdgSavesearch", "0", "btnOk", "OK");
+            Assert.Equal("quay132", Sql("SELECT SEARCHTEXT FROM SAVESEARCH WHERE SSNAME = 'Quay132'"));
+        }
     }
 }
