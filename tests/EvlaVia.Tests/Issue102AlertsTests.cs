@@ -45,8 +45,8 @@ namespace EvlaVia.Tests
             foreach (Match m in shown)
             {
                 string title = Regex.Unescape(m.Groups[2].Value), content = Regex.Unescape(m.Groups[3].Value);
-                Assert.Contains(content, brenna.GetStringAsync(site.Url + "PopupAlert.aspx?EventId=" + m.Groups[1].Value + "&TaskTitle=" + Uri.EscapeDataString(title)
-                    + "&TaskContent=" + Uri.EscapeDataString(content) + "&TaskId=" + m.Groups[5].Value + "&EventType=" + m.Groups[4].Value).Result);
+                Assert.Contains(content, System.Net.WebUtility.HtmlDecode(brenna.GetStringAsync(site.Url + "PopupAlert.aspx?EventId=" + m.Groups[1].Value + "&TaskTitle=" + Uri.EscapeDataString(title)
+                    + "&TaskContent=" + Uri.EscapeDataString(content) + "&TaskId=" + m.Groups[5].Value + "&EventType=" + m.Groups[4].Value).Result));   // the text as shown
             }
             Assert.Contains("{\"d\":null}", Alerts(brenna));   // each once
 
