@@ -97,14 +97,18 @@ namespace EvlaVia
             return ctx != null && ctx.Session != null && ctx.Session["dtUserSetting"] != null && !string.IsNullOrEmpty(clsAppSetting.ApplicationSetting.UserID);
         }
 
-        /// <summary>Sends a visitor without a signed-in session back to the login page; blnRedirect false: the page is
-        /// a window or frame of Main, so the login page opens in the top window.</summary>
+        /// <summary>Sends a visitor without a signed-in session back to the login page and ends the request; blnRedirect
+        /// false: the page is a window or frame of Main, so the login page opens in the top window.</summary>
         public static void CheckUserLogin(bool blnRedirect = true)
         {
             if (LoggedIn()) return;
             var ctx = HttpContext.Current;
             string login = VirtualPathUtility.ToAbsolute("~/Default.aspx");
-            if (blnRedirect) { ctx.Response.Redirect(login, false); ctx.ApplicationInstance.CompleteRequest(); return; }
+            // Mono does not always raise the request's end again after a page's catch took it, and the page goes on to
+            // its postback handlers: its form's load, before them, ends the request once more
+            var page = ctx.Handler as Page;
+            if (page != null && page.Form != null) page.Form.Load += (s, e) => ctx.Response.End();
+            if (blnRedirect) { ctx.Response.Redirect(login); return; }
             ctx.Response.Clear();
             ctx.Response.Write("<script type=\"text/javascript\">window.top.location.href=" + HttpUtility.JavaScriptStringEncode(login, true) + ";</script>");
             ctx.Response.End();
