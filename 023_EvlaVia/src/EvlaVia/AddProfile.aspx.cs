@@ -36,12 +36,9 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    // The login check runs only on first load. Postbacks go on to open the
-                    // connection directly.
-                    Common.CheckUserLogin(false);
-                }
+                // The login check runs on every request, postbacks included, before the
+                // connection is opened.
+                Common.CheckUserLogin(false);
                 objDB = new clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
 

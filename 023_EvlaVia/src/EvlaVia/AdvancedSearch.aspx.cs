@@ -46,10 +46,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
                 if (!IsPostBack)
                 {
                     objDB = new clsSQLDBOperation(Common.GetConnStr());

@@ -38,8 +38,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!this.IsPostBack)
-                    Common.CheckUserLogin(false);
+                Common.CheckUserLogin(false);
 
                 objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();

@@ -35,8 +35,7 @@ protected void Page_Load(Object sender, EventArgs e)
 {
     try
     {
-        if (!IsPostBack)
-            Common.CheckUserLogin(false);
+        Common.CheckUserLogin(false);
 
         if (!IsPostBack)
         {

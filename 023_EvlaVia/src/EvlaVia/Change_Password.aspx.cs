@@ -32,10 +32,7 @@ public class Change_Password : System.Web.UI.Page
     {
         try
         {
-            if (!IsPostBack)
-            {
-                Common.CheckUserLogin(false);
-            }
+            Common.CheckUserLogin(false);
 
             struid = Request["USERID"]; //here we are getting the UserId from the request
             Session["struid"] = struid;

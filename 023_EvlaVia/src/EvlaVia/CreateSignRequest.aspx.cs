@@ -63,10 +63,7 @@ namespace EvlaVia
         {
             try
             {
-                if (IsPostBack == false)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
                 string EName;
                 DataTable dtrecp;
                 DataColumn[] colsPk;

@@ -24,11 +24,8 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack == true)
-                {
-                    // Check if user is valid
-                    Common.CheckUserLogin();
-                }
+                // Check if user is valid
+                Common.CheckUserLogin();
 
                 if (!IsPostBack == true)
                 {

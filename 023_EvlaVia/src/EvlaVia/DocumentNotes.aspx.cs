@@ -20,8 +20,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                    Common.CheckUserLogin(false); // to redirect a user back to login page if application is logout
+                Common.CheckUserLogin(false); // to redirect a user back to login page if application is logout
 
                 if (!IsPostBack)
                 {

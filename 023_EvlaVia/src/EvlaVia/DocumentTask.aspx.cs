@@ -37,8 +37,7 @@ namespace EvlaVia
 
             try
             {
-                if (!IsPostBack)
-                    Common.CheckUserLogin(false);
+                Common.CheckUserLogin(false);
 
                 if (Request["viewtype"] != null)
                 { CalViewType = Request["viewtype"].Trim(); }

@@ -34,11 +34,7 @@ namespace EvlaVia
         {
           
         
-            if (!IsPostBack)
-            {
-                Common.CheckUserLogin(false);
-        
-            }
+            Common.CheckUserLogin(false);
 
         }
 

@@ -61,8 +61,7 @@ namespace EvlaVia
             try
             {
 
-                if (!IsPostBack)
-                    Common.CheckUserLogin(false);
+                Common.CheckUserLogin(false);
                 objDB = new clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
                 try

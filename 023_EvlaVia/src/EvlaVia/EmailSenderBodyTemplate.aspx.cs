@@ -56,8 +56,7 @@ namespace EvlaVia
         {
             try
             {
-                if (IsPostBack == false)
-                    Common.CheckUserLogin(false);
+                Common.CheckUserLogin(false);
                 objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
 

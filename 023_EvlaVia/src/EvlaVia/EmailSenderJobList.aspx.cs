@@ -33,8 +33,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack == true)
-                    Common.CheckUserLogin(false);
+                Common.CheckUserLogin(false);
                 objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
                 dsProfile = new DataSet();

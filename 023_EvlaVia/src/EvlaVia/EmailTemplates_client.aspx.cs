@@ -32,10 +32,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin();
-                }
+                Common.CheckUserLogin();
                 objDB = new clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
 

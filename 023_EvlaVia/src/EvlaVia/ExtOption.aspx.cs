@@ -19,10 +19,7 @@ namespace EvlaVia
         {
             try
             {
-                if (IsPostBack == false)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
 
                 if (IsPostBack == false)
                 {

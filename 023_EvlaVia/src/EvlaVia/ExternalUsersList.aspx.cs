@@ -33,10 +33,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!this.IsPostBack)
-                {
-                    Common.CheckUserLogin();
-                }
+                Common.CheckUserLogin();
                 if (IsPostBack == false)
                 {                
                     DB = new clsSQLDBOperation(Common.GetConnStr());

@@ -239,8 +239,7 @@ namespace EvlaVia
         {
             try
             {
-                if (IsPostBack == false)
-                    Common.CheckUserLogin(false);
+                Common.CheckUserLogin(false);
                 FFID = Request["ID"].Trim();
                 if (IsPostBack == false)
                 {

@@ -36,11 +36,8 @@ namespace EvlaVia
         {
             try
             {
-                if (IsPostBack == false)
-                {
-                    Common.CheckUserLogin(false);
-                }
-                else
+                Common.CheckUserLogin(false);
+                if (IsPostBack)
                 {
                     if (Request[postEventArgumentID].Contains("SearchFromFolder##"))
                     {

@@ -28,10 +28,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
 
                 gdFlag.ControlStyle.BackColor = System.Drawing.Color.White;
 

@@ -64,10 +64,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
                 if (!IsPostBack)
                 {
                     lblMaxFileSize.Text = string.Format(lblMaxFileSize.Text, Math.Round((Convert.ToDecimal(ASPxUploadControl1.ValidationSettings.MaxFileSize) / 1024 / 1024), 2));

@@ -22,10 +22,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
             }
             catch (Exception ex)
             {

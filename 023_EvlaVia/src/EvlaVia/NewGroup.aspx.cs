@@ -43,10 +43,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
                 string LstrActionType = Request["ACTIONTYPE"];
                 ACTIONTYPE = Convert.ToInt32(LstrActionType.ToString());
                 GROUPID = Request["GROUPID"].ToString().Trim();

@@ -64,10 +64,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack == true)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
 
                 if (IsPostBack == false)
                 {

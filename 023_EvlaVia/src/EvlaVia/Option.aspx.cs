@@ -50,8 +50,8 @@ namespace EvlaVia
         {
             try
             {
-                // The login check runs only on the first request and is skipped on postbacks.
-                if (!IsPostBack) { Common.CheckUserLogin(false); }
+                // The login check runs on every request, postbacks included.
+                Common.CheckUserLogin(false);
                
                 if (!IsPostBack)
                 {

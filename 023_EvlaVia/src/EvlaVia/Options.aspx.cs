@@ -74,8 +74,8 @@ namespace EvlaVia
         {
             try
             {
-                // The login check runs only on the first load. Postbacks from this page skip it.
-                if (!IsPostBack) Common.CheckUserLogin(false);
+                // The login check runs on every request, postbacks included.
+                Common.CheckUserLogin(false);
 
                 if (!IsPostBack)
                 {

@@ -22,10 +22,7 @@ namespace EvlaVia
 
         protected void Page_Load(object sender, EventArgs e)
         {
-            if (!IsPostBack)
-            {
-                Common.CheckUserLogin();
-            }
+            Common.CheckUserLogin();
 
             if (!IsPostBack)
             {

@@ -31,10 +31,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin();
-                }
+                Common.CheckUserLogin();
                 if (!IsPostBack)
                 {
                     this.ViewState["FFID"] = Request.QueryString["FFID"];

@@ -30,8 +30,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                    Common.CheckUserLogin(false);
+                Common.CheckUserLogin(false);
 
                 if (!this.IsPostBack)
                 {

@@ -37,8 +37,7 @@ namespace EvlaVia
 
         protected void Page_Load(object sender, EventArgs e)
         {
-            if (!IsPostBack)
-                Common.CheckUserLogin(false);
+            Common.CheckUserLogin(false);
 
             objDB = new clsSQLDBOperation(Common.GetConnStr());
             objDB.OpenConnection();

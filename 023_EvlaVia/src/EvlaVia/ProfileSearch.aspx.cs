@@ -42,10 +42,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
                 lblContName.Text = Resources.Resource.ContentSearchTooltip;
                 objDB = new clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();

@@ -14,10 +14,7 @@ namespace EvlaVia
         {
             try
             {
-                if ((!IsPostBack))
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
                 if ((!IsPostBack))
                 {
                     // Profile PF0001 gets its mappings shown but cannot have a base or dynamic

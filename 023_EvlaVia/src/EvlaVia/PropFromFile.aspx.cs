@@ -50,10 +50,7 @@ namespace EvlaVia
 
         protected void Page_Load(object sender, EventArgs e)
         {
-            if (!IsPostBack)
-            {
-                Common.CheckUserLogin(false);
-            }
+            Common.CheckUserLogin(false);
             if (!IsPostBack)
             {
                 SubmissionID = UploadControlHelper.GenerateUploadedFilesStorageKey();

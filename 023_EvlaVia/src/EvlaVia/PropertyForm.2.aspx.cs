@@ -30,10 +30,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
                 FFID = Request["FID"].Trim();
                 Session["PROPERTYFORMFFID"] = Request["FID"].Trim();
 

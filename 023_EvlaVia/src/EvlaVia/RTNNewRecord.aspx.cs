@@ -69,10 +69,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
                 if (!IsPostBack)
                 {
                     clfrm =(CallFrom) Convert.ToInt16(Request["CallFromRecord"]);

@@ -25,10 +25,7 @@ namespace EvlaVia
         protected void Page_Load(object sender, EventArgs e)
         {
              
-            if (!IsPostBack)
-            {
-                Common.CheckUserLogin(false);
-            }           
+            Common.CheckUserLogin(false);
             if (!IsPostBack)
             {              
               FillGrid();

@@ -43,10 +43,7 @@ namespace EvlaVia
         clsSQLDBOperation objDB = null;
         protected void Page_Load(object sender, EventArgs e)
         {
-            if (!IsPostBack)
-            {
-                Common.CheckUserLogin(false);
-            }
+            Common.CheckUserLogin(false);
             try
             {
                 objDB = new clsSQLDBOperation(Common.GetConnStr());

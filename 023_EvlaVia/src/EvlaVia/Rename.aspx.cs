@@ -34,8 +34,7 @@ namespace EvlaVia
 
             try
             {
-                if (!IsPostBack)
-                    Common.CheckUserLogin(false);
+                Common.CheckUserLogin(false);
                 Page.Form.DefaultButton = btnOK.UniqueID;
 
                 if (Request["FID"] != null)

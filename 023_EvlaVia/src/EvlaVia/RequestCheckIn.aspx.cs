@@ -16,9 +16,7 @@ namespace EvlaVia {
         #endregion
         #region Page Events
         protected void Page_Load(object sender, EventArgs e) {
-            if (!IsPostBack) {
-                Common.CheckUserLogin(false);
-            }
+            Common.CheckUserLogin(false);
 
             if (!IsPostBack) {
                 try {

@@ -31,10 +31,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!this.IsPostBack)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
                 
                 CultureInfo ci = Thread.CurrentThread.CurrentCulture;
                 Response.Write(ci.DisplayName.ToString());

@@ -25,10 +25,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
                 if (!string.IsNullOrEmpty(Request["SID"]))
                 {
                     SID = Request["SID"].Trim().Replace("'", "''");

@@ -37,11 +37,8 @@ namespace EvlaVia
         {
             try
             {
-                // The login check runs only on the first request. Postbacks are not checked here.
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                // The login check runs on every request, postbacks included.
+                Common.CheckUserLogin(false);
                 if (!IsPostBack)
                 {
                     txtSectionName.Focus();

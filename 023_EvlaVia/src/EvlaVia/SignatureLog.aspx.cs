@@ -41,8 +41,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                    Common.CheckUserLogin(false);
+                Common.CheckUserLogin(false);
                 objDB = new clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
 

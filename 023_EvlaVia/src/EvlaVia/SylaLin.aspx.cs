@@ -35,10 +35,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
                 if (!IsPostBack)
                 {
                     lnkChange.Attributes.Add("onClick", "return false;");

@@ -25,11 +25,8 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    // Check user is log in or nor
-                    Common.CheckUserLoginMain();
-                }
+                // Check user is log in or nor
+                Common.CheckUserLoginMain();
 
                 if (!IsPostBack)
                 {

@@ -23,10 +23,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
                 TaskID = Request["TID"].Trim();
                 UserType = Request["UType"].Trim();
 

@@ -26,10 +26,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin();
-                }
+                Common.CheckUserLogin();
                 if (!IsPostBack)
                 {
                     ShowDocumentTasksPanel(Request["FID"].Trim());

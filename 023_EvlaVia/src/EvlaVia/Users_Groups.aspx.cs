@@ -167,8 +167,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                    Common.CheckUserLogin(false);
+                Common.CheckUserLogin(false);
 
                 //Fill in users and groups initially                   
                 if (!IsPostBack)

@@ -25,10 +25,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
                 if (!IsPostBack)
                 {
                     this.WFInstanceID = Convert.ToInt32(Request["WFINSID"].Trim());

@@ -16,7 +16,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack) { Common.CheckUserLogin(); }                 
+                Common.CheckUserLogin();
 
                 if (!IsPostBack)
                 {

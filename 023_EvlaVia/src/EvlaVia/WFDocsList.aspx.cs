@@ -34,7 +34,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack) { Common.CheckUserLogin(); }
+                Common.CheckUserLogin();
 
                 if (!IsPostBack)
                 {

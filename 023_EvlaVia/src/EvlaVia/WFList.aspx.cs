@@ -54,12 +54,8 @@ namespace EvlaVia
         {
             try
             {
-                // The login check runs only on the first load; postbacks and callbacks rely on it
-                // having run then.
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                // The login check runs on every request, postbacks and callbacks included.
+                Common.CheckUserLogin(false);
                 if(!IsPostBack)
                 {
                     FillGrid();

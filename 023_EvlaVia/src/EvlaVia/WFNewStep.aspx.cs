@@ -51,8 +51,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                    Common.CheckUserLogin();
+                Common.CheckUserLogin();
                 if (!IsPostBack)
                 {
                     // MODE is required. If it is absent, Request["MODE"] is null and ToString

@@ -89,10 +89,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    EvlaVia.Common.CheckUserLogin(false);
-                }
+                EvlaVia.Common.CheckUserLogin(false);
 
                 if (!this.IsPostBack)
                 {

@@ -33,10 +33,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!Page.IsPostBack)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
                 if (Page.IsPostBack == false)
                 {
                     OpMode = Request["MODE"].ToString().Trim();

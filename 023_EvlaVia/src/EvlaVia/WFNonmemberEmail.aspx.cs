@@ -34,11 +34,8 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    // Only the first request checks the login.
-                    Common.CheckUserLogin(false);
-                }
+                // Every request checks the login, postbacks included.
+                Common.CheckUserLogin(false);
 
                 if (!IsPostBack)
                 {

@@ -42,10 +42,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
                 // UNIKEY is read on every request, including postbacks and callbacks, so the page
                 // must always be opened with it in the query.
                 uniqueKey = Request["UNIKEY"].ToString();

@@ -12,10 +12,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
                 ASPxCheckBox1.Checked = true;
             }
             catch (Exception ex)

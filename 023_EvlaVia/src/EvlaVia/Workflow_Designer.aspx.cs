@@ -50,12 +50,9 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {                                        
-                    // The login check runs only on the first request. The static web methods below
-                    // do not repeat it.
-                    Common.CheckUserLogin(false);
-                }
+                // The login check runs on every request, postbacks included. The static web methods below
+                // do not repeat it.
+                Common.CheckUserLogin(false);
 
                 if (!IsPostBack)
                 {

@@ -36,10 +36,7 @@ namespace EvlaVia
         {
             try
             {
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
                 if ((!IsPostBack))
                 {
                     TokenID = string.IsNullOrEmpty(Request["TOKENID"]) ? "" : Request["TOKENID"].ToString().Trim();

@@ -12,10 +12,7 @@ namespace EvlaVia
             try
             {
 
-                if (IsPostBack == false)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
                 if (!IsPostBack)
                 {
                     FillGrid();

@@ -23,10 +23,7 @@ namespace EvlaVia
         clsSQLDBOperation objDB;
         protected void Page_Load(object sender, EventArgs e)
         {
-            if (!this.IsPostBack)
-            {
-                Common.CheckUserLogin(false);
-            }
+            Common.CheckUserLogin(false);
             if (Request.QueryString["LINK"] == "SL")
             {
                 DataSet ds = new SharedHistory().GetSharedHistory(Request.QueryString["TOKENID"], clsAppSetting.ApplicationSetting.UserID);

@@ -31,10 +31,7 @@ namespace EvlaVia
 
             try
             {
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin(false);
-                }
+                Common.CheckUserLogin(false);
                 // clr=FL asks for a file-type icon. Any other clr value is read as a signed ARGB
                 // integer for a colour swatch.
                 if ((Request["clr"] == "FL"))

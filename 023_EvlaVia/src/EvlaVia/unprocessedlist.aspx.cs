@@ -46,10 +46,7 @@ namespace EvlaVia
 
         protected void Page_Load(object sender, EventArgs e)
         {
-            if (!IsPostBack)
-            {
-                Common.CheckUserLogin(false);
-            }
+            Common.CheckUserLogin(false);
 
             // Both values are read on every request, postbacks included, because btnOK_Click
             // branches on Operation and the grid is not rebuilt on postback.

@@ -16,10 +16,7 @@ namespace EvlaVia.SignRequest
             try
             {
                 /*User Login Checking*/
-                if (!IsPostBack)
-                {
-                    Common.CheckUserLogin(true);
-                }
+                Common.CheckUserLogin(true);
                 if (!Page.IsPostBack)
                 {
                     clsSQLDBOperation objDbOp = new clsSQLDBOperation(Common.GetConnStr());
