@@ -68,5 +68,19 @@ namespace EvlaVia.Tests
             Assert.Equal(0, Convert.ToInt32(Sql("SELECT COUNT(*) FROM TASKROUTING WHERE TASKID = 'RS00001322'")));
             Sql("DELETE FROM TASKROUTING WHERE TASKID IN ('TR00001322', 'RS00001322')");
         }
+
+        [Fact]
+        public void MarkDoneWithoutALoginLeavesTheTaskAsItWas()
+        {
+            Sql("INSERT INTO TASK (TASKID, TASKTYPE, TASKTITLE, DUEDATE, PRIORITY, OWNERID, STATUS) VALUES ('TK00001023', 'Personal', 'Feed the cat', '2031-03-01', 'N', 'UR0001', 'C')");
+            LoginToExplorer();
+            string page = "Task_Reminder.aspx?TASKID=TK00001023&TASKTITLE=Feed%20the%20cat&DUEDATE=03/01/2031&MEMBERID=-1&MEMBERNAME=";
+            string html = Get(page);
+            // the reminder's Mark done posted back by a client with no session: the task stays as it was
+            var values = new System.Collections.Generic.Dictionary<string, string> { { "btnCancel", "OK" }, { Regex.Match(html, "id=\"optMarkDone_I\" name=\"([^\"]*)\"").Groups[1].Value, "optMarkDone" } };
+            Send(Client(new System.Net.CookieContainer()), page, html, values);
+            Assert.Equal("C", Sql("SELECT STATUS FROM TASK WHERE TASKID = 'TK00001023'"));
+            Sql("DELETE FROM TASK WHERE TASKID = 'TK00001023'");
+        }
     }
 }
