@@ -505,9 +505,15 @@ namespace EvlaVia
         public static string UploadName(string fileName)
         {
             string name = Guid.NewGuid().ToString("N") + Path.GetFileName(fileName);
-            if (Array.IndexOf(new[] { ".asax", ".ascx", ".ashx", ".asmx", ".asp", ".aspx", ".axd", ".config", ".cshtml", ".rem", ".soap", ".svc", ".vbhtml" }, Path.GetExtension(name).ToLowerInvariant()) >= 0)
+            if (RunsOnServer(name))
                 name += ".upload";
             return name;
+        }
+
+        /// <summary>Whether the server runs a file with this name's extension (a page, handler, service or settings file).</summary>
+        public static bool RunsOnServer(string fileName)
+        {
+            return Array.IndexOf(new[] { ".asax", ".ascx", ".ashx", ".asmx", ".asp", ".aspx", ".axd", ".config", ".cshtml", ".rem", ".soap", ".svc", ".vbhtml" }, Path.GetExtension(fileName).ToLowerInvariant()) >= 0;
         }
         #endregion
 

@@ -73,11 +73,6 @@ namespace EvlaVia.eForms
             { }
         }
 
-        private static readonly string[] BlockedExtensions =
-        {
-            ".asax", ".ascx", ".ashx", ".asmx", ".asp", ".aspx", ".axd", ".config", ".cshtml", ".rem", ".soap", ".svc", ".vbhtml"
-        };
-
         private static bool IsBlockedFileName(string name)
         {
             string trimmed = name.TrimEnd('.', ' ');
@@ -85,7 +80,7 @@ namespace EvlaVia.eForms
             {
                 return true;
             }
-            return Array.IndexOf(BlockedExtensions, Path.GetExtension(trimmed).ToLowerInvariant()) >= 0;
+            return Common.RunsOnServer(trimmed);
         }
 
         public bool IsReusable
