@@ -44,7 +44,7 @@ namespace RESTMelranex
                 strSQLFile = "";
                 strSQLFolder = "";
                 // The date range is built only when Days is not -99. With -99, strSQLFile and
-                // strSQLFolder stay empty when they are placed into the WHERE clauses below.
+                // strSQLFolder hold an always-true condition, so no date filter applies.
                 if ((nDays != -99))
                 {
                     // Subtracting from DateTime.Today means the range starts at a day boundary.
@@ -67,6 +67,11 @@ namespace RESTMelranex
                         strSQLFile = "(F.FILEMODIFIEDDATE BETWEEN '" + strFromDate + "' AND '" + strToDate + "')";
                         strSQLFolder = "(F.FOLDERMODIFIEDDATE BETWEEN '" + strFromDate + "' AND '" + strToDate + "')";
                     }
+                }
+                else
+                {
+                    strSQLFile = "(1=1)";
+                    strSQLFolder = "(1=1)";
                 }
                 DB = new clsSQLDBOperation(connStr);
                 DB.OpenConnection();
@@ -269,6 +274,10 @@ namespace RESTMelranex
             {
                 // Every exception becomes result code "1", with the full exception text appended
                 // to the common message, instead of a transport-level fault.
+                if (DB != null)
+                {
+                    DB.closeConnection();
+                }
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
                 arrResponse.Add(common_exception_msg + exception.ToString());
@@ -311,9 +320,9 @@ namespace RESTMelranex
 
                 // Kilobytes are converted to bytes. For example, From = 10 and To = 20 gives
                 // BETWEEN 10240 AND 20480. If From is greater than To, BETWEEN matches nothing.
-                // The multiplication is int arithmetic, so inputs above 2,097,151 do not fit in
+                // The multiplication is long arithmetic, so every int input fits in
                 // the product.
-                strSQLFile = "(F.FILESIZE BETWEEN " + (From * 1024).ToString() + " AND " + (To * 1024).ToString() + ")";
+                strSQLFile = "(F.FILESIZE BETWEEN " + ((long)From * 1024).ToString() + " AND " + ((long)To * 1024).ToString() + ")";
 
                 DB = new clsSQLDBOperation(connStr);
                 DB.OpenConnection();
@@ -394,6 +403,10 @@ namespace RESTMelranex
             }
             catch (Exception exception)
             {
+                if (DB != null)
+                {
+                    DB.closeConnection();
+                }
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
                 arrResponse.Add(common_exception_msg + exception.ToString());
@@ -593,8 +606,8 @@ namespace RESTMelranex
                     dtSearch = DB.storeProcedureDataTable("API_ADVANCESEARCH", arrParam, arrValue, null);
                     dsSearchData.Tables.Add(dtSearch);
                 }
-                // The connection is closed only on this path. The exception path returns without
-                // reaching this line.
+                // The connection is closed here on success. The exception path closes it in the
+                // catch block.
                 DB.closeConnection();
                 int dRowCount = 0;
                 for (int i = 0; i < dsSearchData.Tables.Count; i++)
@@ -626,6 +639,10 @@ namespace RESTMelranex
             {
                 // Failures are reported in the response body as result code "1" with the exception
                 // text, the same way as the other searches.
+                if (DB != null)
+                {
+                    DB.closeConnection();
+                }
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
                 arrResponse.Add(common_exception_msg + exception.ToString());
