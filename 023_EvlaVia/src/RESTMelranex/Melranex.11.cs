@@ -118,7 +118,7 @@ namespace RESTMelranex
                     }
                     if (strText.Contains(Resource.DateFormat_hhmmsstt))
                     {
-                        strText = strText.Replace(Resource.DateFormat_hhmmsstt, System.DateTime.Now.ToString("HHmmsstt"));
+                        strText = strText.Replace(Resource.DateFormat_hhmmsstt, System.DateTime.Now.ToString("hhmmsstt"));
                     }
                     if (strText.Contains(Resource.DateFormat_HH))
                     {
