@@ -84,7 +84,7 @@ namespace RESTMelranex
                     strSearchKeywordSQL = strSearchKeywordSQL.Replace("]", "\\]");
                 }
                 strSearchTextPib = strSearchKeywordSQL.Replace("'", "''").Trim();
-                strKeyword_SQL = strSearchTextPib.Replace("?", "_");
+                strKeyword_SQL = strSearchKeywordSQL.Trim().Replace("?", "_");
                 strKeyword_SQL = strKeyword_SQL.Replace("'", "''");
                 int strIndexOf;
                 string strExtractedString;
@@ -121,11 +121,11 @@ namespace RESTMelranex
 
                                 if (string.IsNullOrEmpty(strStoredProcedureString))
                                 {
-                                    strStoredProcedureString = " (CONTAINS (F.DOCUMENT, '" + strKeyword_SQL + "'))";
+                                    strStoredProcedureString = " (CONTAINS (F.DOCUMENT, '" + strExtractedString + "'))";
                                 }
                                 else
                                 {
-                                    strStoredProcedureString = strStoredProcedureString + " AND (CONTAINS (F.DOCUMENT, '" + strKeyword_SQL + "'))";
+                                    strStoredProcedureString = "(" + strStoredProcedureString + " OR (CONTAINS (F.DOCUMENT, '" + strExtractedString + "')))";
                                 }
                                 if (strIndexOf != 1 )
                                 {
@@ -223,7 +223,7 @@ namespace RESTMelranex
                 strUnion = " UNION ";                
                 string strTempFileVersionSearchQuery = null;
 
-                strTempFileVersionSearchQuery = strFolderSearchQuery.ToUpper().Replace("FV.VERSIONNOTE", "F.VERSIONNOTE");
+                strTempFileVersionSearchQuery = strFileVersionSearchQuery.ToUpper().Replace("FV.VERSIONNOTE", "F.VERSIONNOTE");
 
                 strFileInsertQuery = "INSERT INTO #MYTABLESEARCH(FFID,FNAME,FDESC,CRDATE,ACDATE,MDDATE,SEID,ATID,FSIZE,OWNERID,CKOUT,CKNAME, " +
                                      "NOTES,LINKTO,VERSIONS,PAGECOUNTS,FLAGIMAGE,SECTIONNAME,SECTIONID,VERSIONNOTE,ONAME,PROFID,OCR_FLAG,DOCUMENTTYPE,TOKENID,VERSIONOWNER,VOWNERNAME,LOCATION,FLGNAME,PARENTID,HASCHILD,PAGES,DOCID) " +
@@ -412,12 +412,19 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + err.ToString());
+                EvlaVia.Common.Error_Display(err);
+                arrResponse.Add(common_exception_msg + err.Message);
                 LstWithDetails.Result = getAllResponse(arrResponse);
                 return LstWithDetails;
             }
             finally
             {
+                if (DB != null)
+                {
+                    DB.closeConnection();
+                    DB.Dispose();
+                    DB = null;
+                }
                 ResponseFormat = WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
                 WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
             }
@@ -456,7 +463,7 @@ namespace RESTMelranex
                             }
                             else
                             {
-                                strsearchpib = strsearchpib + " OR %" + aWords[sWordCounter] + "%";
+                                strsearchpib = strsearchpib + " OR %" + aWords[sWordCounter].Substring(1);
                             }
                         }
                         else
@@ -617,7 +624,7 @@ namespace RESTMelranex
             catch (Exception err)
             {
                 EvlaVia.Common.Error_Display(err);
-                return null;
+                throw;
             }
             finally
             {
@@ -625,6 +632,7 @@ namespace RESTMelranex
                 {
                     DB.closeConnection();
                     DB.Dispose();
+                    DB = null;
                 }
             }
         }
