@@ -35,6 +35,7 @@ namespace RESTMelranex
             string SameCaseString;
             string BooleanTextSearch, JoinLookIn;
             int TableCount;
+            DBOperation.clsSQLDBOperation SearchDB = null;
             try
             {
 
@@ -84,7 +85,7 @@ namespace RESTMelranex
 
                 PCaseString = PCaseString + " OR (UPPER(F.NOTES) LIKE '" + Text.Replace(" OR ", "' OR UPPER(F.NOTES) LIKE '").ToUpper().Trim() + "')";
 
-                VersionString = "(UPPER(FV.VERSIONNOTE) LIKE '" + Text.Replace(" OR ", "' ESCAPE '' OR UPPER(FV.VERSIONNOTE) LIKE '").ToUpper().Trim() + "' ESCAPE '\\')";
+                VersionString = "(UPPER(FV.VERSIONNOTE) LIKE '" + Text.Replace(" OR ", "' ESCAPE '\\' OR UPPER(FV.VERSIONNOTE) LIKE '").ToUpper().Trim() + "' ESCAPE '\\')";
 
                 strContainsString = "(CONTAINS (F.DOCUMENT, '" + BooleanTextSearch + "'))";
 
@@ -123,6 +124,7 @@ namespace RESTMelranex
 
                 DB = new DBOperation.clsSQLDBOperation(connStr);
                 DB.OpenConnection();
+                SearchDB = DB;
 
                 FolderLookIn = LookIn;
 
@@ -319,6 +321,8 @@ namespace RESTMelranex
             }
             finally
             {
+                if (SearchDB != null)
+                    SearchDB.Dispose();
                 ResponseFormat = WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
                 WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
             }
@@ -342,18 +346,24 @@ namespace RESTMelranex
             }
 
             DB = new DBOperation.clsSQLDBOperation(connStr);
-            DB.OpenConnection();
+            DataTable dt, dtprofile;
+            try
+            {
+                DB.OpenConnection();
 
-            DataTable dt = DB.cmdDataTable("SELECT SSNO,SSNAME,CONDFLG,SFNAME,SDESC,SCONT,SVERSION,SPATH," +
-               " FILECREATED,CHECKEDBY,CONVERT(VARCHAR,FROM_DT,101)AS FROM_DT,CONVERT(VARCHAR,[THROUGH_DT],101) AS THROUGH_DT," +
-               " FILEMODE,DAYS,SIZEMODE,FSIZE,OWNERID,SPROFILE,STEXT,VERSION,SEARCHTEXT,SNOTE,FLAGNAME,SFOLDERFILE,SOWNER,SECURITY,TYPEOFSEARCH,SHOWCRITERIA, SRCH_IN_CURNT_FOLDER, ARCHIVED,PS_CRDTCRITERIA,PS_CRDTVALUE,PS_MDDTCRITERIA,PS_MDDTVALUE," +
-               " PS_TEXTINFILE, PS_DOCID FROM SAVESEARCH WHERE SSNO ='" + (SSNO ?? "").Replace("'", "''") + "'");
-            DataTable dtprofile = DB.cmdDataTable("SELECT SSNO,PROFILEID, PROPERTYID, PROPERTYVALUE, CRITERIA, CONDITION, WITHABOVE FROM SAVESEARCHPROFILE WHERE SSNO='" + (SSNO ?? "").Replace("'", "''") + "'");
+                dt = DB.cmdDataTable("SELECT SSNO,SSNAME,CONDFLG,SFNAME,SDESC,SCONT,SVERSION,SPATH," +
+                   " FILECREATED,CHECKEDBY,CONVERT(VARCHAR,FROM_DT,101)AS FROM_DT,CONVERT(VARCHAR,[THROUGH_DT],101) AS THROUGH_DT," +
+                   " FILEMODE,DAYS,SIZEMODE,FSIZE,OWNERID,SPROFILE,STEXT,VERSION,SEARCHTEXT,SNOTE,FLAGNAME,SFOLDERFILE,SOWNER,SECURITY,TYPEOFSEARCH,SHOWCRITERIA, SRCH_IN_CURNT_FOLDER, ARCHIVED,PS_CRDTCRITERIA,PS_CRDTVALUE,PS_MDDTCRITERIA,PS_MDDTVALUE," +
+                   " PS_TEXTINFILE, PS_DOCID FROM SAVESEARCH WHERE SSNO ='" + (SSNO ?? "").Replace("'", "''") + "'");
+                dtprofile = DB.cmdDataTable("SELECT SSNO,PROFILEID, PROPERTYID, PROPERTYVALUE, CRITERIA, CONDITION, WITHABOVE FROM SAVESEARCHPROFILE WHERE SSNO='" + (SSNO ?? "").Replace("'", "''") + "'");
 
 
-            DB.closeConnection();
-
-            DB.Dispose();
+                DB.closeConnection();
+            }
+            finally
+            {
+                DB.Dispose();
+            }
 
             if (dt.Rows.Count > 0)
             {
@@ -376,7 +386,7 @@ namespace RESTMelranex
                 objsearch.FLAGNAME = dt.Rows[0]["FLAGNAME"].ToString();
                 objsearch.SOWNER = dt.Rows[0]["SOWNER"].ToString();
                 objsearch.SECURITY = dt.Rows[0]["SECURITY"].ToString();
-                objsearch.UserID = UserID;
+                objsearch.UserID = Userid;
                 objsearch.NamePathRequired = true;
                 if (dt.Rows[0]["SHOWCRITERIA"].ToString() == "Y")
                     objsearch.SHOWCRITERIA = true;
@@ -523,7 +533,14 @@ namespace RESTMelranex
                     arrResponse.Add("0");
                     arrResponse.Add(common_success_msg);
                     objRetMembers.Result = getAllResponse(arrResponse);
-                    objRetMembers.Detail = FillProfSearchDetails(SearchResult.Tables["FILE"], UserID);
+                    objRetMembers.Detail = FillProfSearchDetails(SearchResult.Tables["FILE"], Userid);
+                }
+                else
+                {
+                    arrResponse = new ArrayList();
+                    arrResponse.Add("1");
+                    arrResponse.Add(blnak_data_msg);
+                    objRetMembers.Result = getAllResponse(arrResponse);
                 }
                 return objRetMembers;
             }
