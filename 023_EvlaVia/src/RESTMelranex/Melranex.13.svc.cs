@@ -94,7 +94,7 @@ namespace RESTMelranex
                             DataRow[] dr = dtProfileDetail.Select("SSNO='" + objGetAll.SSNO + "'");
 
                             int count = 0;
-                            while (i <= dr.Length - 1)
+                            while (count <= dr.Length - 1)
                             {
                                 JalraVex.SearchProfile objProfDtl = new JalraVex.SearchProfile();
                                 objProfDtl.ISearchProfile_SSNO = dr[count]["SSNO"].ToString();
@@ -102,13 +102,14 @@ namespace RESTMelranex
                                 objProfDtl.Profileid = dr[count]["PROFILEID"].ToString();
                                 objProfDtl.Propertyid = dr[count]["PROPERTYID"].ToString();
                                 objProfDtl.PropertyValue = dr[count]["PROPERTYVALUE"].ToString();
-                                objProfDtl.DataType = dr[count]["DATATYPE"].ToString();
+                                objProfDtl.DataType = dtProfileDetail.Columns.Contains("DATATYPE") ? dr[count]["DATATYPE"].ToString() : "";
                                 objProfDtl.Criteria = dr[count]["CRITERIA"].ToString();
                                 objProfDtl.Withabove = dr[count]["WITHABOVE"].ToString();
                                 ProfDetailList.Add(objProfDtl);
                                 count = count + 1;
 
                             }
+                            objGetAll.PROFILEDETAILS = ProfDetailList;
 
                         }
 
@@ -158,7 +159,7 @@ namespace RESTMelranex
                 objsearch.CONDFLG = "2";
 
                 //Filename
-                if (objPrfAdvSrch.sName.ToString() == "")
+                if ((objPrfAdvSrch.sName ?? "").ToString() == "")
                 {
                     objsearch.SFNAME = "N";
                 }
@@ -168,7 +169,7 @@ namespace RESTMelranex
                 }
 
                 //Filedesc
-                if (objPrfAdvSrch.sDesc.ToString() == "")
+                if ((objPrfAdvSrch.sDesc ?? "").ToString() == "")
                 {
                     objsearch.SDESC = "N";
                 }
@@ -178,7 +179,7 @@ namespace RESTMelranex
                 }
 
                 //'Versionnote
-                if (objPrfAdvSrch.sNotes.ToString() == "")
+                if ((objPrfAdvSrch.sNotes ?? "").ToString() == "")
                 {
                     objsearch.SNOTE = "N";
                 }
@@ -190,7 +191,7 @@ namespace RESTMelranex
 
 
                 //Created date
-                if (objPrfAdvSrch.sCrdtCond.ToString() == "")
+                if ((objPrfAdvSrch.sCrdtCond ?? "").ToString() == "")
                 {
                     objsearch.PS_CRDTCRITERIA = "";
                     objsearch.PS_CRDTVALUE = "";
@@ -204,7 +205,7 @@ namespace RESTMelranex
 
 
                 //'Modified Date
-                if (objPrfAdvSrch.sModtCond.ToString() == "")
+                if ((objPrfAdvSrch.sModtCond ?? "").ToString() == "")
                 {
 
                     objsearch.PS_MDDTCRITERIA = "";
@@ -232,7 +233,7 @@ namespace RESTMelranex
 
 
 
-                if (objPrfAdvSrch.sDocStatus.ToString() == "")
+                if ((objPrfAdvSrch.sDocStatus ?? "").ToString() == "")
                 {
                     objsearch.FLAGNAME = "";
                 }
@@ -241,7 +242,7 @@ namespace RESTMelranex
                     objsearch.FLAGNAME = objPrfAdvSrch.sDocStatus;
                 }
 
-                if (objPrfAdvSrch.sTextInsideFile.ToString() == "")
+                if ((objPrfAdvSrch.sTextInsideFile ?? "").ToString() == "")
                 {
                     objsearch.PS_TEXTINFILE = "";
                 }
@@ -420,7 +421,7 @@ namespace RESTMelranex
                         }
                         else
                         {
-                            ret = ret + " OR %" + srcharr[i] + "%";
+                            ret = ret + " OR %" + srcharr[i].Substring(1) + "%";
                         }
                     }
                     else
@@ -499,7 +500,7 @@ namespace RESTMelranex
                         }
                         else
                         {
-                            objd.Icon = Path.GetExtension(dr["FNAME"].ToString().ToLower()).ToString().Substring(1);
+                            objd.Icon = Path.GetExtension(dr["FNAME"].ToString().ToLower()).ToString().TrimStart('.');
                         }
 
                         objdetail.Add(objd);
@@ -557,7 +558,7 @@ namespace RESTMelranex
                             }
                             else
                             {
-                                osearch.Icon = Path.GetExtension(dr["FNAME"].ToString().ToLower()).ToString().Substring(1);
+                                osearch.Icon = Path.GetExtension(dr["FNAME"].ToString().ToLower()).ToString().TrimStart('.');
                             }
 
                             objsearch.Add(osearch);
@@ -799,8 +800,16 @@ namespace RESTMelranex
                         {
                             DB = new DBOperation.clsSQLDBOperation(connStr);
                             DB.OpenConnection();
-                            string username = (string)(DB.cmdExecuteScalar("SELECT USERNAME FROM USERMASTER WHERE USERID='" + (uid ?? "").Replace("'", "''") + "'", false));
-                            DB.closeConnection();
+                            string username;
+                            try
+                            {
+                                username = (string)(DB.cmdExecuteScalar("SELECT USERNAME FROM USERMASTER WHERE USERID='" + (uid ?? "").Replace("'", "''") + "'", false));
+                            }
+                            finally
+                            {
+                                DB.closeConnection();
+                                DB.Dispose();
+                            }
 
                             nNote = string.Format(Resources.Resource.Doc_Notes, EvlaVia.Common.GetServerDate_DocNotes(), username.ToUpper(), System.Environment.NewLine, "", "", "");
 
