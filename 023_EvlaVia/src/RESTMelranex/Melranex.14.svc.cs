@@ -97,7 +97,7 @@ public partial class Melranex : IAuthentication, IUserDetail, IFileDetail, IProf
         {
             arrResponse = new ArrayList();
 
-            arrResponse.Add("0"); //(int)ResponseCode.Success
+            arrResponse.Add("1"); //(int)ResponseCode.InvalidSuccess
             arrResponse.Add(common_exception_msg + ex.ToString());
 
             objUpload.Result = getAllResponse(arrResponse);
@@ -171,10 +171,20 @@ public partial class Melranex : IAuthentication, IUserDetail, IFileDetail, IProf
             DB = new clsSQLDBOperation(connStr);
             DB.OpenConnection();
 
-            string strcabid = DB.cmdExecuteScalar("SELECT dbo.GETPARENTID('" + (objSetSection.FFID ?? "").Replace("'", "''") + "')", false).ToString();
+            string strcabid;
+            try
+            {
+                strcabid = DB.cmdExecuteScalar("SELECT dbo.GETPARENTID('" + (objSetSection.FFID ?? "").Replace("'", "''") + "')", false).ToString();
+            }
+            catch
+            {
+                DB.closeConnection();
+                throw;
+            }
 
             if (string.IsNullOrEmpty(strcabid) || strcabid == "-1")
             {
+                DB.closeConnection();
                 arrResponse = new ArrayList();
 
                 arrResponse.Add("1"); //(int)ResponseCode.InvalidSuccess
@@ -265,7 +275,7 @@ public partial class Melranex : IAuthentication, IUserDetail, IFileDetail, IProf
 
                 return objUpload;
             }
-            if (string.IsNullOrEmpty(objRename.NewName.ToString().Trim()))
+            if (string.IsNullOrEmpty((objRename.NewName ?? "").Trim()))
             {
                 arrResponse = new ArrayList();
 
@@ -311,6 +321,10 @@ public partial class Melranex : IAuthentication, IUserDetail, IFileDetail, IProf
             if (objRename.FFID.ToString().StartsWith("FL"))
             {
                 objRename.NewName = objRename.NewName + Path.GetExtension(DB.cmdExecuteScalar("SELECT FILENAME FROM CONTAINER WHERE FILEID='" + objRename.FFID.Replace("'", "''") + "'", false).ToString());
+                this.DB.closeConnection();
+            }
+            else
+            {
                 this.DB.closeConnection();
             }
 
@@ -477,6 +491,7 @@ public partial class Melranex : IAuthentication, IUserDetail, IFileDetail, IProf
             // to check profile is allowed on that file/folder
             if (new System.Data.DataView(this.DB.storeProcedureDataTable("API_POSTVALUES", arrParam, arrValue), "PROFILEID = '" + id + "'", "PROFILEID", DataViewRowState.CurrentRows).Count == 0)
             {
+                this.DB.closeConnection();
                 arrResponse = new ArrayList();
 
                 arrResponse.Add("1"); //(int)ResponseCode.InvalidSuccess
@@ -503,13 +518,16 @@ public partial class Melranex : IAuthentication, IUserDetail, IFileDetail, IProf
             else
                 arrValue.Add(USERID);
 
+            // the post method puts a connection of its own into this.DB
+            this.DB.closeConnection();
+
             this.ExecuteStoreProcedurePostMethod(arrParam, arrValue);
 
             if (string.IsNullOrEmpty(objSetProfile.IndexValues))
             {
                 arrResponse = new ArrayList();
 
-                arrResponse.Add("1"); //(int)ResponseCode.InvalidSuccess
+                arrResponse.Add("0"); //(int)ResponseCode.Success
                 arrResponse.Add(common_success_msg);
 
                 objUpload.Result = getAllResponse(arrResponse);
@@ -534,6 +552,8 @@ public partial class Melranex : IAuthentication, IUserDetail, IFileDetail, IProf
                 arrValue.Add(objUser.UserId);
 
             dt = this.DB.storeProcedureDataTable("GETALL", arrParam, arrValue);
+
+            this.DB.closeConnection();
 
             System.Xml.Linq.XDocument xmldoc = System.Xml.Linq.XDocument.Parse(objSetProfile.IndexValues);
 
@@ -726,6 +746,8 @@ public partial class Melranex : IAuthentication, IUserDetail, IFileDetail, IProf
             arrResponse.Add(common_exception_msg + ex.ToString());
 
             objUpload.Result = getAllResponse(arrResponse);
+            if (this.DB != null)
+                this.DB.closeConnection();
             return objUpload;
         }
         finally
@@ -803,6 +825,8 @@ public partial class Melranex : IAuthentication, IUserDetail, IFileDetail, IProf
         this.DB.OpenConnection();
 
         bool Restricted = this.DB.cmdExecuteScalar("SELECT DBO.ISCABINETRESTRICTED('" + (objNewFolder.ParentID ?? "").Replace("'", "''") + "')", false).ToString() == "True" ? true : false;
+
+        this.DB.closeConnection();
 
         arrResponse = new ArrayList();
 
