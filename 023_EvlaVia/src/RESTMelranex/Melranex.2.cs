@@ -92,9 +92,8 @@ namespace RESTMelranex
             {
                 arrResponse = new System.Collections.ArrayList();
                 arrResponse.Add("1");
-                // The full exception text, including the stack trace, is appended to the message
-                // returned to the caller.
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                // The exception's message is returned to the caller, without its stack trace.
+                arrResponse.Add(common_exception_msg + ex.Message);
                 UGResult.Result = getAllResponse(arrResponse);
                 return UGResult;
             }
@@ -215,9 +214,15 @@ namespace RESTMelranex
 
                 DB = new clsSQLDBOperation(connStr);
                 DB.OpenConnection();
-                // The connection is closed only when the call succeeds.
-                dt = DB.storeProcedureDataTable("API_USERDETAIL", arrTagName, arrTagValue, null);
-                DB.closeConnection();
+                // The connection is closed whether or not the call succeeds.
+                try
+                {
+                    dt = DB.storeProcedureDataTable("API_USERDETAIL", arrTagName, arrTagValue, null);
+                }
+                finally
+                {
+                    DB.closeConnection();
+                }
                 return dt;
             }
             catch (Exception ex)
@@ -334,10 +339,17 @@ namespace RESTMelranex
                 // Users get ORDERKEY 1 and groups get 2, so all users come before all groups, each
                 // sorted by name. Only active, non-read-only users with DELFLAG '1' are listed.
                 // UNION also drops rows that are exact duplicates.
-                ds = DB.cmdDataset("SELECT USERID AS ATTACHMENTID,USERNAME " +
-                " AS ATTACHMENTNAME,1 ORDERKEY,'PATH' AS ICON FROM USERMASTER WHERE DELFLAG='1' AND READONLYUSER=0 AND ACTIVE='1' " +
-                "UNION SELECT GROUPID,GROUPNAME,2 ORDERKEY,'PATH' AS ICON FROM GROUPMASTER " +
-                "ORDER BY ORDERKEY ASC,ATTACHMENTNAME ASC");
+                try
+                {
+                    ds = DB.cmdDataset("SELECT USERID AS ATTACHMENTID,USERNAME " +
+                    " AS ATTACHMENTNAME,1 ORDERKEY,'PATH' AS ICON FROM USERMASTER WHERE DELFLAG='1' AND READONLYUSER=0 AND ACTIVE='1' " +
+                    "UNION SELECT GROUPID,GROUPNAME,2 ORDERKEY,'PATH' AS ICON FROM GROUPMASTER " +
+                    "ORDER BY ORDERKEY ASC,ATTACHMENTNAME ASC");
+                }
+                finally
+                {
+                    DB.closeConnection();
+                }
 
                 // Only the first table of the returned set is read.
                 if (ds.Tables[0].Rows.Count > 0)
