@@ -487,10 +487,6 @@ namespace RESTMelranex
 
                     UserReturn.Result = getAllResponse(arrResponse);
 
-                    
-                    DB.closeConnection();
-                    DB.Dispose();
-
                     UserReturn.UserDetail = Detail;
 
                     return UserReturn;
@@ -510,6 +506,11 @@ namespace RESTMelranex
             }
             finally
             {
+                if (DB != null)
+                {
+                    DB.closeConnection();
+                    DB.Dispose();
+                }
                 ResponseFormat = System.ServiceModel.Web.WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
                 WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
             }
@@ -628,9 +629,15 @@ namespace RESTMelranex
                 DB = new DBOperation.clsSQLDBOperation(connStr);
                 DB.OpenConnection();
 
-                DS = DB.storeProcedureDataset("API_FILEDETAIL", arrParam, arrValue);
-
-                DB.closeConnection();
+                try
+                {
+                    DS = DB.storeProcedureDataset("API_FILEDETAIL", arrParam, arrValue);
+                }
+                finally
+                {
+                    DB.closeConnection();
+                    DB.Dispose();
+                }
 
                 if (DS.Tables[0].Rows.Count > 0)
                 {
@@ -789,9 +796,15 @@ namespace RESTMelranex
                 DB = new DBOperation.clsSQLDBOperation(connStr);
                 DB.OpenConnection();
 
-                DS = DB.storeProcedureDataset("API_FILEDETAIL", arrParam, arrValue);
-
-                DB.closeConnection();
+                try
+                {
+                    DS = DB.storeProcedureDataset("API_FILEDETAIL", arrParam, arrValue);
+                }
+                finally
+                {
+                    DB.closeConnection();
+                    DB.Dispose();
+                }
 
                 if (DS.Tables[0].Rows.Count > 0)
                 {
