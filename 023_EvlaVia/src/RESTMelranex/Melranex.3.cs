@@ -226,7 +226,7 @@ namespace RESTMelranex
                     }
                 }
 
-                if ((obj.ReadOnlyUser.ToLower() == "true" || obj.ReadOnlyUser.ToLower() == "1") && iAction == (int)SaveAction.Add)
+                if (!string.IsNullOrEmpty(obj.ReadOnlyUser) && (obj.ReadOnlyUser.ToLower() == "true" || obj.ReadOnlyUser.ToLower() == "1") && iAction == (int)SaveAction.Add)
                 {
                     if (noReadOnlyUserCreated() >= str_NoOfReadOnlyuser)
                     {
@@ -787,12 +787,14 @@ namespace RESTMelranex
                 CreateUserReturn _retUn = new CreateUserReturn();
                 arrResponse = new ArrayList();
                 arrResponse.Add("0");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 _retUn.Result = getAllResponse(arrResponse);
                 return _retUn;
             }
             finally
             {
+                if (DB != null)
+                    DB.closeConnection();
                 ResponseFormat = WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
                 WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
             }
