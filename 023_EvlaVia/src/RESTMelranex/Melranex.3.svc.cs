@@ -79,8 +79,14 @@ namespace RESTMelranex
                 arrValue.Add(DBNull.Value); arrValue.Add(DBNull.Value);
                 DB = new clsSQLDBOperation(connStr);
                 DB.OpenConnection();
-                dsdetail = DB.storeProcedureDataset("API_FILEDETAIL", arrParam, arrValue);
-                DB.closeConnection();
+                try
+                {
+                    dsdetail = DB.storeProcedureDataset("API_FILEDETAIL", arrParam, arrValue);
+                }
+                finally
+                {
+                    DB.closeConnection();
+                }
                 if (dsdetail.Tables[0].Rows.Count > 0)
                 {
                     List<FileDetail> lstFile = new List<FileDetail>();
@@ -741,8 +747,14 @@ namespace RESTMelranex
                 arrValue.Add((int)2); arrValue.Add(FileID); arrValue.Add(UserID);
                 DB = new clsSQLDBOperation(connStr);
                 DB.OpenConnection();
-                dtProfile = DB.storeProcedureDataTable("GETALL", arrParam, arrValue);
-                DB.closeConnection();
+                try
+                {
+                    dtProfile = DB.storeProcedureDataTable("GETALL", arrParam, arrValue);
+                }
+                finally
+                {
+                    DB.closeConnection();
+                }
                 if (dtProfile.Rows.Count > 0)
                 {
                     List<FileDetail> lstFile = new List<FileDetail>();
