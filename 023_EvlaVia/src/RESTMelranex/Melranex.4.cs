@@ -141,6 +141,7 @@ namespace RESTMelranex
                                                 break;
                                             }
                                         }
+                                        if (string.IsNullOrEmpty(obj.DefaultSecurity)) { obj.DefaultSecurity = "8"; }
                                     }
                                     if (string.IsNullOrEmpty(obj.NewFolder)) { obj.NewFolder = chrSearchRistts[9].ToString().ToLower() == "y" ? "true" : "false"; }
                                     if (string.IsNullOrEmpty(obj.Export)) { obj.Export = chrSearchRistts[10].ToString().ToLower() == "y" ? "true" : "false"; }
@@ -287,10 +288,10 @@ namespace RESTMelranex
                         arrDbType.Add(SqlDbType.NVarChar);
                         arrSize.Add(obj.GroupName.Trim().Length);
                         arrParam.Add("GDESC"); //2
-                        arrValue.Add(obj.Description.Trim());
+                        arrValue.Add((obj.Description ?? string.Empty).Trim());
                         arrType.Add(1);
                         arrDbType.Add(SqlDbType.NVarChar);
-                        arrSize.Add(obj.Description.Trim().Length);
+                        arrSize.Add((obj.Description ?? string.Empty).Trim().Length);
                         arrParam.Add("UID"); //3
                         arrValue.Add(obj.UserID);
                         arrType.Add(1);
@@ -345,6 +346,7 @@ namespace RESTMelranex
             }
             finally
             {
+                if (DB != null) { DB.closeConnection(); DB.Dispose(); }
                 ResponseFormat = WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
                 WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
             }
