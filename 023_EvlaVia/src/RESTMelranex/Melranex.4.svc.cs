@@ -23,6 +23,7 @@ namespace RESTMelranex
             // Created before the try so that any failure returns this empty table rather than
             // null.
             DataTable dt = new DataTable();
+            bool connOpened = false;
             try
             {
                 ArrayList arrParam = new ArrayList();
@@ -73,22 +74,24 @@ namespace RESTMelranex
                 {
                     for (int iParam = 0; iParam < arrParameter.Count; iParam++)
                     {
-                        if (arrParameter[iParam] == arrParam[i])
+                        if (Equals(arrParameter[iParam], arrParam[i]))
                         {
                             arrValue[i] = arrayValue[iParam].ToString(); break;
                         }
                     }
                 }
                 // The connection is opened and closed per call. If the procedure throws,
-                // closeConnection is skipped and the catch returns the empty table.
+                // the catch closes the connection and returns the empty table.
                 DB = new clsSQLDBOperation(connStr);
                 DB.OpenConnection();
+                connOpened = true;
                 dt = DB.storeProcedureDataTable("API_FILEDETAIL", arrParam, arrValue);
                 DB.closeConnection();
                 return dt;
             }
             catch (Exception)
             {
+                if (connOpened) DB.closeConnection();
                 return dt;
             }
         }
@@ -161,6 +164,7 @@ namespace RESTMelranex
         #region IProfile
         public List<Profile> GetAllProfiles(string TokenID)
         {
+            bool connOpened = false;
             try
             {
                 // On an invalid token the message goes into the single placeholder item, because
@@ -178,6 +182,7 @@ namespace RESTMelranex
                 }
                 DB = new clsSQLDBOperation(connStr);
                 DB.OpenConnection();
+                connOpened = true;
                 DataTable dt = DB.cmdDataTable("SELECT PROFILEID, PROFILENAME, PROFILEDESC FROM PROFILE");
                 List<Profile> profile = new List<Profile>();
                 foreach (DataRow dr in dt.Rows)
@@ -193,6 +198,7 @@ namespace RESTMelranex
             }
             catch (Exception ex)
             {
+                if (connOpened) DB.closeConnection();
                 List<Profile> obj3 = new List<Profile>();
                 Profile objprofile = new Profile();
                 obj3.Add(objprofile);
@@ -218,6 +224,7 @@ namespace RESTMelranex
         public Profile_extended_data GetAllProfilesO(string TokenID)
         {
             Profile_extended_data objp = new Profile_extended_data();
+            bool connOpened = false;
             try
             {
                 if (!cacheExist(TokenID))
@@ -231,6 +238,7 @@ namespace RESTMelranex
                 }
                 DB = new clsSQLDBOperation(connStr);
                 DB.OpenConnection();
+                connOpened = true;
                 DataTable dt = DB.storeProcedureDataTable("PROF_GETALLPROFILES", new ArrayList(), new ArrayList());
                 List<Profile_extended> profile = new List<Profile_extended>();
                 foreach (DataRow dr in dt.Rows)
@@ -289,6 +297,7 @@ namespace RESTMelranex
                     profile.Add(pro);
                 }
                 DB.closeConnection();
+                connOpened = false;
                 objp.Detail = profile;
                 arrResponse = new ArrayList();
                 arrResponse.Add("0");
@@ -301,6 +310,7 @@ namespace RESTMelranex
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
                 arrResponse.Add(common_exception_msg + ex.ToString());
+                if (connOpened) DB.closeConnection();
                 objp.Result = getAllResponse(arrResponse);
                 return objp;
             }
@@ -321,6 +331,7 @@ namespace RESTMelranex
             DataTable dt = new DataTable();
 
             Profile_mappings_data objp = new Profile_mappings_data();
+            bool connOpened = false;
             try
             {
                 if (!cacheExist(TokenID))
@@ -334,6 +345,7 @@ namespace RESTMelranex
                 }
                 DB = new clsSQLDBOperation(connStr);
                 DB.OpenConnection();
+                connOpened = true;
                 // A null ProfileID is sent as an empty string, and each single quote is doubled so
                 // the value stays inside the SQL string literal, e.g. O'Neil becomes O''Neil.
                 DataTable dtprofilemap = DB.cmdDataTable("SELECT  PROFILEID, MAPPEDTO, FORMAT, MAPID, LOCKED, FORMATNAME FROM PROFILEPROPMAPPING WHERE PROFILEID='" + (ProfileID ?? string.Empty).Replace("'", "''") + "'");
@@ -355,6 +367,7 @@ namespace RESTMelranex
 
                 DB.closeConnection();
                 DB.Dispose();
+                connOpened = false;
                 arrResponse = new ArrayList();
                 arrResponse.Add("0");
                 arrResponse.Add(common_success_msg);
@@ -367,6 +380,7 @@ namespace RESTMelranex
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
                 arrResponse.Add(common_exception_msg + ex.ToString());
+                if (connOpened) { DB.closeConnection(); DB.Dispose(); }
 
                 objp.Result = getAllResponse(arrResponse);
                 return objp;
