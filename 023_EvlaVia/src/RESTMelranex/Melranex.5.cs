@@ -317,8 +317,14 @@ namespace RESTMelranex
                 DataTable dt = new DataTable();
                 DB = new DBOperation.clsSQLDBOperation(connStr);
                 DB.OpenConnection();
-                dt = DB.cmdDataTable("SELECT FLAGID,FLGNAME,FLAGIMAGEID,FLGDESC  FROM FLAGMASTER ORDER BY UPPER(FLGNAME)");
-                DB.closeConnection();
+                try
+                {
+                    dt = DB.cmdDataTable("SELECT FLAGID,FLGNAME,FLAGIMAGEID,FLGDESC  FROM FLAGMASTER ORDER BY UPPER(FLGNAME)");
+                }
+                finally
+                {
+                    DB.closeConnection();
+                }
                 if (dt.Rows.Count > 0)
                 {
                     List<FlagList> objlistFlagList = new List<FlagList>();
@@ -585,7 +591,15 @@ namespace RESTMelranex
                 }
                 DB = new DBOperation.clsSQLDBOperation(connStr);
                 DB.OpenConnection();
-                var fileVer = DB.cmdExecuteScalar("SELECT DBO.ISFLAGMAINTAINVERSION('" + (FFID ?? "").Replace("'", "''") + "')", false);
+                object fileVer = null;
+                try
+                {
+                    fileVer = DB.cmdExecuteScalar("SELECT DBO.ISFLAGMAINTAINVERSION('" + (FFID ?? "").Replace("'", "''") + "')", false);
+                }
+                finally
+                {
+                    DB.closeConnection();
+                }
 
                 if (fileVer.ToString() == "True")
                 {
@@ -757,8 +771,14 @@ namespace RESTMelranex
                 
                 DB = new DBOperation.clsSQLDBOperation(connStr);
                 DB.OpenConnection();
-                dt = DB.storeProcedureDataTable("GETALL", arrParam, arrValue, null);
-                DB.closeConnection();
+                try
+                {
+                    dt = DB.storeProcedureDataTable("GETALL", arrParam, arrValue, null);
+                }
+                finally
+                {
+                    DB.closeConnection();
+                }
                 if (dt.Rows.Count > 0)
                 {
                     List<FileFolderDetails> objlistFileFolderDetails = new List<FileFolderDetails>();
