@@ -100,10 +100,7 @@ namespace RESTMelranex
                     return FF;
                 }
 
-                if (String.IsNullOrEmpty(UserID))
-                {
-                    UserID = GetUserID(TokenID);
-                }
+                UserID = GetUserID(TokenID);
 
                 arrParam = new ArrayList();
                 arrValue = new ArrayList();
@@ -124,13 +121,18 @@ namespace RESTMelranex
 
                 DB = new clsSQLDBOperation(connStr);
                 DB.OpenConnection();
-                dt = DB.storeProcedureDataset("FILLFOLDERFILES", arrParam, arrValue);
-
                 DataTable dtSecurity = new DataTable();
-                dt.Tables[1].TableName = "SECURITY";
-                dtSecurity = dt.Tables["SECURITY"].Copy();
+                try
+                {
+                    dt = DB.storeProcedureDataset("FILLFOLDERFILES", arrParam, arrValue);
 
-                DB.closeConnection();
+                    dt.Tables[1].TableName = "SECURITY";
+                    dtSecurity = dt.Tables["SECURITY"].Copy();
+                }
+                finally
+                {
+                    DB.closeConnection();
+                }
 
                 if (dt.Tables[0].Rows.Count > 0)
                 {
@@ -226,10 +228,7 @@ namespace RESTMelranex
                     return FF;
                 }
 
-                if (String.IsNullOrEmpty(UserID))
-                {
-                    UserID = GetUserID(TokenID);
-                }
+                UserID = GetUserID(TokenID);
 
                 arrParam = new ArrayList();
                 arrValue = new ArrayList();
@@ -244,14 +243,18 @@ namespace RESTMelranex
 
                 DB = new clsSQLDBOperation(connStr);
                 DB.OpenConnection();
-                dt = DB.storeProcedureDataset("SELECTDRFL", arrParam, arrValue);
-
                 DataTable dtSecurity = new DataTable();
-                dt.Tables[1].TableName = "SECURITY";
-                dtSecurity = dt.Tables["SECURITY"].Copy();
+                try
+                {
+                    dt = DB.storeProcedureDataset("SELECTDRFL", arrParam, arrValue);
 
-
-                DB.closeConnection();
+                    dt.Tables[1].TableName = "SECURITY";
+                    dtSecurity = dt.Tables["SECURITY"].Copy();
+                }
+                finally
+                {
+                    DB.closeConnection();
+                }
 
                 if (dt.Tables[0].Rows.Count > 0)
                 {
@@ -365,7 +368,14 @@ namespace RESTMelranex
                 List<FileFolderDetails> ListFileFolderDetails = new List<FileFolderDetails>();
 
                 FileFolderDetails FFDetails = new FileFolderDetails();
-                FFDetails.Notes = System.Convert.ToString(DB.storeProcedureScalar("DBO.[GETNOTES]", arrParam, arrValue, arrType, ref arrReturn, arrDbType, arrSize));
+                try
+                {
+                    FFDetails.Notes = System.Convert.ToString(DB.storeProcedureScalar("DBO.[GETNOTES]", arrParam, arrValue, arrType, ref arrReturn, arrDbType, arrSize));
+                }
+                finally
+                {
+                    DB.closeConnection();
+                }
 
                 ListFileFolderDetails.Add(FFDetails);
 
@@ -375,7 +385,6 @@ namespace RESTMelranex
                 FF.Result = getAllResponse(arrResponse);
                 FF.Detail = ListFileFolderDetails;
 
-                DB.closeConnection();
                 return FF;
             }
             catch (Exception e)
@@ -597,8 +606,15 @@ namespace RESTMelranex
 
                     DB = new clsSQLDBOperation(connStr);
                     DB.OpenConnection();
-                    int maxLoginAttempts = Convert.ToInt32(DB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='LOGINATTEMPTSCOUNT'", false));
-                    DB.closeConnection();
+                    int maxLoginAttempts;
+                    try
+                    {
+                        maxLoginAttempts = Convert.ToInt32(DB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='LOGINATTEMPTSCOUNT'", false));
+                    }
+                    finally
+                    {
+                        DB.closeConnection();
+                    }
 
                     dt = ExecuteStoreProcedureUserDetail(arrParam, arrValue);
 
