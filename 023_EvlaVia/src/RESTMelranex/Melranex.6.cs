@@ -137,6 +137,7 @@ namespace RESTMelranex
             }
             finally
             {
+                if (DB != null) DB.closeConnection();
                 ResponseFormat = WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
                 WebOperationContext.Current.OutgoingResponse.Format = (WebMessageFormat?)getReturnResponse(ResponseFormat);
             }
@@ -232,6 +233,8 @@ namespace RESTMelranex
                         dupidentify = Convert.ToString(DB.cmdExecuteScalar("SELECT DBO.ISDUPLICATEBYNAME('" + sName.Replace("'", "''").ToUpper() + "','" + DestID.Replace("'", "''") + "',0)", false));
                     else
                         dupidentify = Convert.ToString(DB.cmdExecuteScalar("SELECT DBO.ISDUPLICATEBYNAME('" + sName.Replace("'", "''").ToUpper() + "','" + DestID.Replace("'", "''") + "',1)", false));
+                    arrParam = new ArrayList();
+                    arrValue = new ArrayList();
                     if (dupidentify == "-1")
                     {
                         arrParam.Add("FFID");
@@ -292,6 +295,7 @@ namespace RESTMelranex
             }
             finally
             {
+                if (DB != null) DB.closeConnection();
                 ResponseFormat = WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
                 WebOperationContext.Current.OutgoingResponse.Format = (WebMessageFormat?)getReturnResponse(ResponseFormat);
             }
@@ -354,6 +358,7 @@ namespace RESTMelranex
             }
             finally
             {
+                if (DB != null) DB.closeConnection();
                 ResponseFormat = WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
                 WebOperationContext.Current.OutgoingResponse.Format = (WebMessageFormat?)getReturnResponse(ResponseFormat);
             }
@@ -396,6 +401,7 @@ namespace RESTMelranex
                 DB = new DBOperation.clsSQLDBOperation(connStr);
                 DB.OpenConnection();
                 sPID = DB.cmdExecuteScalar("SELECT DBO.GETPROFILEBYNAME('" + (Profile ?? "").Replace("'", "''") + "')", false).ToString(); // 'Get Profile ID
+                DB.closeConnection();
                 ArrayList arrProfParam = new ArrayList();
                 ArrayList arrProfValue = new ArrayList();
                 arrProfParam.Add("FLAG");
@@ -429,6 +435,8 @@ namespace RESTMelranex
                 }
                 catch (Exception)
                 {
+                    if (!string.IsNullOrEmpty(IndexValue))
+                        throw;
                 }
 
                 arrParam = new ArrayList();
@@ -464,13 +472,14 @@ namespace RESTMelranex
                 FFID = "";
                 sPID = "";
                 arrResponse = new ArrayList();
-                arrResponse.Add(0);
+                arrResponse.Add("1");
                 arrResponse.Add(common_exception_msg + ex.ToString());
                 oFilederders.Result = getAllResponse(arrResponse);
                 return oFilederders;
             }
             finally
             {
+                if (DB != null) DB.closeConnection();
                 ResponseFormat = WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
                 WebOperationContext.Current.OutgoingResponse.Format = (WebMessageFormat?)getReturnResponse(ResponseFormat);
             }
@@ -514,6 +523,7 @@ namespace RESTMelranex
                 DB = new DBOperation.clsSQLDBOperation(connStr);
                 DB.OpenConnection();
                 sPID = DB.cmdExecuteScalar("SELECT DBO.GETPROFILEBYNAME('" + (objProfile.Profile ?? "").Replace("'", "''") + "')", false).ToString(); // 'Get Profile ID
+                DB.closeConnection();
                 ArrayList arrProfParam = new ArrayList();
                 ArrayList arrProfValue = new ArrayList();
                 arrProfParam.Add("FLAG");
@@ -553,6 +563,8 @@ namespace RESTMelranex
                 }
                 catch (Exception)
                 {
+                    if (!string.IsNullOrEmpty(objProfile.IndexValues))
+                        throw;
                 }
 
                 arrParam = new ArrayList();
@@ -608,13 +620,14 @@ namespace RESTMelranex
                 objProfile.FFID = "";
                 sPID = "";
                 arrResponse = new ArrayList();
-                arrResponse.Add(0);
+                arrResponse.Add("1");
                 arrResponse.Add(common_exception_msg + ex.ToString());
                 oFilederders.Result = getAllResponse(arrResponse);
                 return oFilederders;
             }
             finally
             {
+                if (DB != null) DB.closeConnection();
                 ResponseFormat = WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
                 WebOperationContext.Current.OutgoingResponse.Format = (WebMessageFormat?)getReturnResponse(ResponseFormat);
             }
@@ -677,6 +690,7 @@ namespace RESTMelranex
             }
             finally
             {
+                if (DB != null) DB.closeConnection();
                 ResponseFormat = WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
                 WebOperationContext.Current.OutgoingResponse.Format = (WebMessageFormat?)getReturnResponse(ResponseFormat);
             }
