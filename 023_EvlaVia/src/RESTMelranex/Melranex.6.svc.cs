@@ -61,7 +61,7 @@ namespace RESTMelranex
                     objFileFolders.Result = getAllResponse(arrResponse);
                     return objFileFolders;
                 }
-                if (string.IsNullOrEmpty(UserID))
+                if (string.IsNullOrEmpty(UserID) || UserID != GetUserID(TokenID))
                 {
                     UserID = GetUserID(TokenID);
                 }
@@ -81,11 +81,17 @@ namespace RESTMelranex
                 arrValue.Add(Convert.ToInt32(End));
                 DB = new DBOperation.clsSQLDBOperation(connStr);
                 DB.OpenConnection();
-                ds = DB.storeProcedureDataset("FILLFOLDERFILES", arrParam, arrValue, null, null, null, null);
                 DataTable dtSec = new DataTable();
-                ds.Tables[1].TableName = "SECURITY";
-                dtSec = ds.Tables["SECURITY"].Copy();
-                DB.closeConnection();
+                try
+                {
+                    ds = DB.storeProcedureDataset("FILLFOLDERFILES", arrParam, arrValue, null, null, null, null);
+                    ds.Tables[1].TableName = "SECURITY";
+                    dtSec = ds.Tables["SECURITY"].Copy();
+                }
+                finally
+                {
+                    DB.closeConnection();
+                }
 
                 if (ds.Tables[0].Rows.Count > 0)
                 {
@@ -174,20 +180,19 @@ namespace RESTMelranex
             string userid = "";
             try
             {
-                if (string.IsNullOrEmpty(TokenID))
+                if (!cacheExist(TokenID))
                 {
-                    userid = User;
+                    arrResponse = new ArrayList();
+                    arrResponse.Add("1");
+                    arrResponse.Add(InvalidTokenResponse);
+                    objEventnotification.Result = getAllResponse(arrResponse);
+                    return objEventnotification;
                 }
-                if (string.IsNullOrEmpty(User))
-                {
-                    userid = GetUserID(TokenID);
-                }
-                else
-                {
-                    userid = User;
-                }
+                userid = GetUserID(TokenID);
                 DB = new DBOperation.clsSQLDBOperation(connStr);
                 DB.OpenConnection();
+                try
+                {
                 string sqlQry = "";
                 string safeUserId = (userid ?? "").Replace("'", "''");
                 if (string.IsNullOrEmpty(LastEventId))
@@ -223,7 +228,6 @@ namespace RESTMelranex
                     arrResponse.Add(common_success_msg);
                     objEventnotification.Result = getAllResponse(arrResponse);
                     objEventnotification.Detail = objEventnotificationList;
-                    DB.closeConnection();
                 }
                 else
                 {
@@ -231,6 +235,11 @@ namespace RESTMelranex
                     arrResponse.Add("1");
                     arrResponse.Add("No Notification");
                     objEventnotification.Result = getAllResponse(arrResponse);
+                }
+                }
+                finally
+                {
+                    DB.closeConnection();
                 }
                 return objEventnotification;
             }
@@ -253,41 +262,54 @@ namespace RESTMelranex
         {
             DB = new DBOperation.clsSQLDBOperation(connStr);
             DB.OpenConnection();
-            ReplaceSpecialSQLCharacters(ref username);
-            string sqlstr = "SELECT USERID FROM USERMASTER WHERE FULLNAME='" + username.Replace("'", "''") + "' AND DELFLAG=1";
-            System.Data.DataTable dt = DB.cmdDataTable(sqlstr);
-            if (dt.Rows.Count > 0)
+            try
             {
-                return dt.Rows[0][0].ToString();
+                ReplaceSpecialSQLCharacters(ref username);
+                string sqlstr = "SELECT USERID FROM USERMASTER WHERE FULLNAME='" + username.Replace("'", "''") + "' AND DELFLAG=1";
+                System.Data.DataTable dt = DB.cmdDataTable(sqlstr);
+                if (dt.Rows.Count > 0)
+                {
+                    return dt.Rows[0][0].ToString();
+                }
+                sqlstr = "SELECT GROUPID FROM GROUPMASTER WHERE GROUPNAME='" + username.Replace("'", "''") + "'";
+                dt = DB.cmdDataTable(sqlstr);
+                if (dt.Rows.Count > 0)
+                {
+                    return dt.Rows[0][0].ToString();
+                }
+                return "-1";
             }
-            sqlstr = "SELECT GROUPID FROM GROUPMASTER WHERE GROUPNAME='" + username.Replace("'", "''") + "'";
-            dt = DB.cmdDataTable(sqlstr);
-            if (dt.Rows.Count > 0)
+            finally
             {
-                return dt.Rows[0][0].ToString();
+                DB.closeConnection();
             }
-            return "-1";
         }
 
         private void GetIndexDataFromName(string indexname, ref string indexid, ref string strdatatype)
         {
             DB = new DBOperation.clsSQLDBOperation(connStr);
             DB.OpenConnection();
-            ReplaceSpecialSQLCharacters(ref indexname);
-            string sqlstr = "SELECT PROPERTYID, DATATYPE FROM PROPERTIES WHERE PROPERTYNAME='" + indexname.Replace("'", "''") + "'";
-            System.Data.DataTable dt = DB.cmdDataTable(sqlstr);
-            if (dt.Rows.Count > 0)
+            try
             {
-                indexid = dt.Rows[0]["PROPERTYID"].ToString();
-                strdatatype = dt.Rows[0]["DATATYPE"].ToString();
+                ReplaceSpecialSQLCharacters(ref indexname);
+                string sqlstr = "SELECT PROPERTYID, DATATYPE FROM PROPERTIES WHERE PROPERTYNAME='" + indexname.Replace("'", "''") + "'";
+                System.Data.DataTable dt = DB.cmdDataTable(sqlstr);
+                if (dt.Rows.Count > 0)
+                {
+                    indexid = dt.Rows[0]["PROPERTYID"].ToString();
+                    strdatatype = dt.Rows[0]["DATATYPE"].ToString();
 
+                }
+                else
+                {
+                    indexid = "-1";
+                    strdatatype = "-1";
+                }
             }
-            else
+            finally
             {
-                indexid = "-1";
-                strdatatype = "-1";
+                DB.closeConnection();
             }
-            DB.closeConnection();
         }
 
         public object ExecuteStoreProcedureDV_Mobile_All(ArrayList arrParameter, ArrayList arrayValue = null, string returnType = "DT")
@@ -336,6 +358,7 @@ namespace RESTMelranex
             }
             catch (Exception)
             {
+                if (DB != null) DB.closeConnection();
                 return objResult;
             }
         }
