@@ -36,7 +36,7 @@ namespace RESTMelranex
                 DataSet DS = new DataSet();
                 // The token is checked before any database work. An unknown token returns code "1"
                 // with no Detail.
-                if (!cacheExist(TokenID))
+                if (!cacheExist(TokenID) || GetLoginDetail(TokenID) == null)
                 {
                     arrResponse = new ArrayList();
                     arrResponse.Add("1");
@@ -229,8 +229,8 @@ namespace RESTMelranex
                     users = DB.storeProcedureDataTable("API_ADVANCESEARCH", arrParam, arrValue);
                     DS.Tables.Add(users);
                 }
-                // The connection is closed only on this success path. An exception thrown earlier
-                // goes to the catch block with the connection still open.
+                // The connection is closed here on the success path. An exception thrown earlier
+                // goes to the catch block, which closes it.
                 DB.closeConnection();
                 total_rec = 0;
                 // Both result tables count toward the total, so any single file or folder hit
@@ -265,6 +265,7 @@ namespace RESTMelranex
                 arrResponse.Add("1");
                 arrResponse.Add(common_exception_msg + ex.ToString());
                 objResult.Result = getAllResponse(arrResponse);
+                try { if (DB != null) DB.closeConnection(); } catch { }
                 return objResult;
             }
             finally
@@ -293,7 +294,7 @@ namespace RESTMelranex
                 DataSet DS = new DataSet();
 
                 //-----------CheckToken----------------
-                if (!cacheExist(TokenID))
+                if (!cacheExist(TokenID) || GetLoginDetail(TokenID) == null)
                 {
                     arrResponse = new ArrayList();
                     arrResponse.Add("1");
@@ -512,6 +513,7 @@ namespace RESTMelranex
                 arrResponse.Add("1");
                 arrResponse.Add(common_exception_msg + ex.ToString());
                 objResult.Result = getAllResponse(arrResponse);
+                try { if (DB != null) DB.closeConnection(); } catch { }
                 return objResult;
             }
             finally
