@@ -22,6 +22,7 @@ namespace RESTMelranex
             string ID;
             string filterPhrase = string.IsNullOrEmpty(SearchPhrase) ? "0" : SearchPhrase.Trim();
             DataTable dt;
+            bool connOpened = false;
             DataSet ds = new DataSet();
             term = Name;
             SearchMembers objSearchResult = new SearchMembers();
@@ -48,6 +49,7 @@ namespace RESTMelranex
                 term = term.Replace("'", "''");
                 switch (filterPhrase)
                 {
+                    default:
                     case "0"://Wild Card
                         term = "%" + term + "%";
                         strQuery = "(UPPER(F.FILENAME) LIKE '" + term.ToString().ToUpper() + "' ESCAPE '\\') OR (UPPER(F.FILEID) LIKE '" + term.ToString().ToUpper() + "' ESCAPE '\\') OR (UPPER(F.DOCID) LIKE '" + term.ToUpper() + "' ESCAPE '\\')";
@@ -70,6 +72,7 @@ namespace RESTMelranex
                 }
                 DB = new clsSQLDBOperation(connStr);
                 DB.OpenConnection();
+                connOpened = true;
 
                 //Look In start();
                 string FOLDERID = DB.cmdExecuteScalar("SELECT DBO.IDFROMPATH('" + (LookIn ?? "").Replace("'", "''") + "')", false).ToString();
@@ -225,6 +228,7 @@ namespace RESTMelranex
                 }
 
                 DB.closeConnection();
+                connOpened = false;
                 int rCount = 0;
                 for (int cc = 0; cc < ds.Tables.Count; cc++)
                 {
@@ -253,6 +257,10 @@ namespace RESTMelranex
             }
             catch (Exception e)
             {
+                if (connOpened)
+                {
+                    DB.closeConnection();
+                }
 
                 arrResponse = new System.Collections.ArrayList();
                 arrResponse.Add("1");
