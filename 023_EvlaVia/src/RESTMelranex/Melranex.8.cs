@@ -122,6 +122,7 @@ namespace RESTMelranex
                     arrResponse.Add("1");
                     arrResponse.Add(EvlaVia.Common.GetMessage("A23") + " " + objNewFolder.Name.Trim() + " " + EvlaVia.Common.GetMessage("A7"));
                     Common_return.Result = getAllResponse(arrResponse);
+                    DB.closeConnection();
                     return Common_return;
                 }
 
@@ -411,7 +412,7 @@ namespace RESTMelranex
                         }
                         // Flag 7 lists the profiles available at the parent folder. A count of
                         // zero means the named profile cannot be used here.
-                        iCounter = new DataView(DB.storeProcedureDataTable("API_POSTVALUES", arrParams, arrVals), "PROFILEID = '" + strProfileId + "'", "PROFILEID", DataViewRowState.CurrentRows).Table.Rows.Count;
+                        iCounter = new DataView(DB.storeProcedureDataTable("API_POSTVALUES", arrParams, arrVals), "PROFILEID = '" + strProfileId + "'", "PROFILEID", DataViewRowState.CurrentRows).Count;
 
                     }
 
@@ -783,11 +784,13 @@ namespace RESTMelranex
                     arrResponse.Add(common_success_msg);
                     Common_return.Result = getAllResponse(arrResponse);
                     Common_return.ReturnClass = CommonDetail_return;
+                    DB.closeConnection();
                     return Common_return;
                 }
 
                 // Reached only when the template has no root row. The response then has no Result
                 // and no ReturnClass.
+                DB.closeConnection();
                 return Common_return;
 
             }
@@ -796,7 +799,7 @@ namespace RESTMelranex
                 DB.closeConnection();
 
                 arrResponse = new ArrayList();
-                arrResponse.Add("0");
+                arrResponse.Add("1");
                 arrResponse.Add(common_exception_msg + ex);
                 Common_return.Result = getAllResponse(arrResponse);
                 return Common_return;
