@@ -98,6 +98,7 @@ namespace RESTMelranex
                         Cts_1 = ds.Tables[0].Rows[C]["ComparisionCriteria"].ToString().Trim().Replace("&amp;", "&").Replace("&lt;", "<").Replace("&gt;", ">").Replace("&quot;", "\"").Replace("&apos;", "'");
                         Cts_2 = ds.Tables[0].Rows[C]["IndexName"].ToString().Trim().Replace("&amp;", "&").Replace("&lt;", "<").Replace("&gt;", ">").Replace("&quot;", "\"").Replace("&apos;", "'");
                         Cts_3 = ds.Tables[0].Rows[C]["IndexValue"].ToString().Trim().Replace("&amp;", "&").Replace("&lt;", "<").Replace("&gt;", ">").Replace("&quot;", "\"").Replace("&apos;", "'"); ;
+                        string Cts_3_Name = Cts_3;
                         // Cts_3 goes through ReplaceSpecialSQLCharacters before it is used in any
                         // clause. Single quotes are doubled again when the clause is built.
                         ReplaceSpecialSQLCharacters(ref Cts_3);
@@ -221,8 +222,8 @@ namespace RESTMelranex
                         // with. The lookup returns -1 when the name is unknown.
                         if (IndType.ToUpper() == "USERGROUP")
                         {
-                            string tempID = Cts_3;
-                            Cts_3 = GetUseridfromName(Cts_3);
+                            string tempID = Cts_3_Name;
+                            Cts_3 = GetUseridfromName(Cts_3_Name);
                             ReplaceSpecialSQLCharacters(ref Cts_3);
                             if (Cts_3 == "-1")
                             {
@@ -269,11 +270,11 @@ namespace RESTMelranex
                             // a connector never starts the expression.
                             if (WhereFile != "")
                             {
-                                WhereFile = WhereFile + " " + indexvalue;
+                                WhereFile = WhereFile + " " + (indexvalue == "" ? "AND" : indexvalue);
                             }
                             if (WhereFolder != "")
                             {
-                                WhereFolder = WhereFolder + " " + indexvalue;
+                                WhereFolder = WhereFolder + " " + (indexvalue == "" ? "AND" : indexvalue);
                             }
                         }
                         // A non-empty Cts_4 means the criterion belongs to a named profile, so its
@@ -487,6 +488,7 @@ namespace RESTMelranex
                     string strLookInID = DB.cmdExecuteScalar("SELECT DBO.IDFROMPATH('" + LookIn.Replace("'", "''") + "')", false).ToString();
                     if (string.IsNullOrEmpty(strLookInID) || strLookInID == "-1")
                     {
+                        DB.closeConnection();
                         arrResponse = new System.Collections.ArrayList();
                         arrResponse.Add("1");
                         arrResponse.Add("Location: " + LookIn + " does not exist.");
@@ -673,6 +675,7 @@ namespace RESTMelranex
             }
             finally
             {
+                if (DB != null) DB.closeConnection();
                 // This runs on every exit, including the early error returns, so each response
                 // uses the format named by the Format query parameter.
                 ResponseFormat = WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
