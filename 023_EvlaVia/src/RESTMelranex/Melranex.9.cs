@@ -41,11 +41,12 @@ namespace RESTMelranex
             string mimeType = "application/unknown";
 
             string ext = System.IO.Path.GetExtension(FileName).ToLower();
-            Microsoft.Win32.RegistryKey regKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(ext);
-
-            if (regKey != null && regKey.GetValue("Content Type") != null)
+            using (Microsoft.Win32.RegistryKey regKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(ext))
             {
-                mimeType = regKey.GetValue("Content Type").ToString();
+                if (regKey != null && regKey.GetValue("Content Type") != null)
+                {
+                    mimeType = regKey.GetValue("Content Type").ToString();
+                }
             }
             return mimeType;
         }
@@ -79,6 +80,7 @@ namespace RESTMelranex
                     arrResponse.Add("1");
                     arrResponse.Add(InvalidTokenResponse);
                     oUpload.Result = getAllResponse(arrResponse);
+                    System.ServiceModel.Web.WebOperationContext.Current.OutgoingResponse.StatusCode = System.Net.HttpStatusCode.Forbidden;
                     return null;
                 }
                 if (FileFolderExist(FileID) == "T")
@@ -90,6 +92,7 @@ namespace RESTMelranex
                         arrResponse.Add("1");
                         arrResponse.Add(common_security_msg);
                         oUpload.Result = getAllResponse(arrResponse);
+                        System.ServiceModel.Web.WebOperationContext.Current.OutgoingResponse.StatusCode = System.Net.HttpStatusCode.Forbidden;
                         return null;
                     }
 
@@ -134,6 +137,7 @@ namespace RESTMelranex
             }
             catch (Exception)
             {
+                System.ServiceModel.Web.WebOperationContext.Current.OutgoingResponse.StatusCode = System.Net.HttpStatusCode.InternalServerError;
                 return null;
             }
         }
@@ -203,8 +207,12 @@ namespace RESTMelranex
                     arrSize.Add(6);
 
                     DB = new DBOperation.clsSQLDBOperation(connStr);
-                    DB.OpenConnection();
-                    DB.storeProcedureNonQuery("DELETESINGLEFILE", arrParam, arrValue, arrType, ref arrReturn, arrDbType, arrSize);
+                    try
+                    {
+                        DB.OpenConnection();
+                        DB.storeProcedureNonQuery("DELETESINGLEFILE", arrParam, arrValue, arrType, ref arrReturn, arrDbType, arrSize);
+                    }
+                    finally { DB.closeConnection(); DB.Dispose(); }
                 }
                 else if (objDelete.FFID.StartsWith("FD"))
                 {
@@ -227,8 +235,12 @@ namespace RESTMelranex
                     arrSize.Add(6);
 
                     DB = new DBOperation.clsSQLDBOperation(connStr);
-                    DB.OpenConnection();
-                    DB.storeProcedureNonQuery("DELETEFILEFOLDER", arrParam, arrValue, arrType, ref arrReturn, arrDbType, arrSize);
+                    try
+                    {
+                        DB.OpenConnection();
+                        DB.storeProcedureNonQuery("DELETEFILEFOLDER", arrParam, arrValue, arrType, ref arrReturn, arrDbType, arrSize);
+                    }
+                    finally { DB.closeConnection(); DB.Dispose(); }
                     if (Convert.ToBoolean(arrReturn[0]) == false)
                     {
                         string NorigthtMessageDelete = Resources.messages.W6;
