@@ -199,6 +199,10 @@ namespace RESTMelranex
             }
             catch (Exception ex)
             {
+                if (DB != null)
+                {
+                    try { DB.closeConnection(); } catch { }
+                }
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
                 arrResponse.Add(common_exception_msg + ex.ToString());
@@ -270,7 +274,7 @@ namespace RESTMelranex
                 {
                     sSearchText = sSearchText.Replace("]", "\\]");
                 }
-                strSearch = sSearchText.Replace("'", "''").Trim().Replace("?", "_");
+                strSearch = sSearchText.Trim().Replace("?", "_");
                 strSearch = strSearch.Replace("'", "''");
                 switch (strSearchFor)
                 {
@@ -304,11 +308,11 @@ namespace RESTMelranex
                                 }
                                 if (string.IsNullOrEmpty(strSearchContent))
                                 {
-                                    strSearchContent = " (CONTAINS (F.DOCUMENT, '" + strSearch + "'))";
+                                    strSearchContent = " (CONTAINS (F.DOCUMENT, '" + strSearchCondition + "'))";
                                 }
                                 else
                                 {
-                                    strSearchContent = strSearchContent + " AND (CONTAINS (F.DOCUMENT, '" + strSearch + "'))";
+                                    strSearchContent = strSearchContent + " OR (CONTAINS (F.DOCUMENT, '" + strSearchCondition + "'))";
                                 }
                                 if (splitPos != 1)
                                 {
@@ -404,6 +408,10 @@ namespace RESTMelranex
             }
             catch (Exception ex)
             {
+                if (DB != null)
+                {
+                    try { DB.closeConnection(); } catch { }
+                }
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
                 arrResponse.Add(common_exception_msg + ex.ToString());
