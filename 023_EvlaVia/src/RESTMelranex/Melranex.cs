@@ -79,15 +79,22 @@ namespace RESTMelranex
 
                 DB = new DBOperation.clsSQLDBOperation(connStr);
                 DB.OpenConnection();
-                Code2FA = (DB.cmdExecuteScalar("SELECT TWOFACODE FROM USERMASTER WHERE USERNAME='" + EscapeSqlText(objTwoFARequest.UserName) + "'", false)).ToString();
-                int LOGINATTEMPTSCOUNT = System.Convert.ToInt32(DB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='LOGINATTEMPTSCOUNT'",false));
+                int LOGINATTEMPTSCOUNT;
                 DataTable UserDetail = new DataTable();
-                arrParam.Add("FLAG");
-                arrValue.Add(0);
-                arrParam.Add("USERNAME");
-                arrValue.Add(objTwoFARequest.UserName);
-                UserDetail = ExecuteStoreProcedureUserDetail(arrParam, arrValue);
-                DB.closeConnection();
+                try
+                {
+                    Code2FA = Convert.ToString(DB.cmdExecuteScalar("SELECT TWOFACODE FROM USERMASTER WHERE USERNAME='" + EscapeSqlText(objTwoFARequest.UserName) + "'", false));
+                    LOGINATTEMPTSCOUNT = System.Convert.ToInt32(DB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='LOGINATTEMPTSCOUNT'",false));
+                    arrParam.Add("FLAG");
+                    arrValue.Add(0);
+                    arrParam.Add("USERNAME");
+                    arrValue.Add(objTwoFARequest.UserName);
+                    UserDetail = ExecuteStoreProcedureUserDetail(arrParam, arrValue);
+                }
+                finally
+                {
+                    DB.closeConnection();
+                }
 
 
                 //if no userdetail is found 
@@ -247,6 +254,10 @@ namespace RESTMelranex
                 objLoginUser.Result = getAllResponse(arrResponse);
                 return objLoginUser;
             }
+            finally
+            {
+                if (DB != null) DB.closeConnection();
+            }
         }
 
         public LoginMember DV_VerifyTwoFA(TwoFARequest objTwoFARequest)
@@ -265,15 +276,22 @@ namespace RESTMelranex
 
                 DB = new DBOperation.clsSQLDBOperation(connStr);
                 DB.OpenConnection();
-                Code2FA = (DB.cmdExecuteScalar("SELECT TWOFACODE FROM USERMASTER WHERE USERNAME='" + EscapeSqlText(objTwoFARequest.UserName) + "'", false)).ToString();
-                int LOGINATTEMPTSCOUNT = System.Convert.ToInt32(DB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='LOGINATTEMPTSCOUNT'", false));
+                int LOGINATTEMPTSCOUNT;
                 DataTable UserDetail = new DataTable();
-                arrParam.Add("FLAG");
-                arrValue.Add(0);
-                arrParam.Add("USERNAME");
-                arrValue.Add(objTwoFARequest.UserName);
-                UserDetail = ExecuteStoreProcedureUserDetail(arrParam, arrValue);
-                DB.closeConnection();
+                try
+                {
+                    Code2FA = Convert.ToString(DB.cmdExecuteScalar("SELECT TWOFACODE FROM USERMASTER WHERE USERNAME='" + EscapeSqlText(objTwoFARequest.UserName) + "'", false));
+                    LOGINATTEMPTSCOUNT = System.Convert.ToInt32(DB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='LOGINATTEMPTSCOUNT'", false));
+                    arrParam.Add("FLAG");
+                    arrValue.Add(0);
+                    arrParam.Add("USERNAME");
+                    arrValue.Add(objTwoFARequest.UserName);
+                    UserDetail = ExecuteStoreProcedureUserDetail(arrParam, arrValue);
+                }
+                finally
+                {
+                    DB.closeConnection();
+                }
 
 
                 //if no userdetail is found 
@@ -454,6 +472,10 @@ namespace RESTMelranex
                 objLoginUser.Result = getAllResponse(arrResponse);
                 return objLoginUser;
             }
+            finally
+            {
+                if (DB != null) DB.closeConnection();
+            }
         }
 
         public LoginMember DV_SendTwoFACodeByEmail(string username)
@@ -470,15 +492,22 @@ namespace RESTMelranex
 
                 DB = new DBOperation.clsSQLDBOperation(connStr);
                 DB.OpenConnection();
-                Code2FA = (DB.cmdExecuteScalar("SELECT TWOFACODE FROM USERMASTER WHERE USERNAME='" + EscapeSqlText(username) + "'", false)).ToString();
-                int LOGINATTEMPTSCOUNT = System.Convert.ToInt32(DB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='LOGINATTEMPTSCOUNT'", false));
+                int LOGINATTEMPTSCOUNT;
                 DataTable UserDetail = new DataTable();
-                arrParam.Add("FLAG");
-                arrValue.Add(0);
-                arrParam.Add("USERNAME");
-                arrValue.Add(username);
-                UserDetail = ExecuteStoreProcedureUserDetail(arrParam, arrValue);
-                DB.closeConnection();
+                try
+                {
+                    Code2FA = Convert.ToString(DB.cmdExecuteScalar("SELECT TWOFACODE FROM USERMASTER WHERE USERNAME='" + EscapeSqlText(username) + "'", false));
+                    LOGINATTEMPTSCOUNT = System.Convert.ToInt32(DB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='LOGINATTEMPTSCOUNT'", false));
+                    arrParam.Add("FLAG");
+                    arrValue.Add(0);
+                    arrParam.Add("USERNAME");
+                    arrValue.Add(username);
+                    UserDetail = ExecuteStoreProcedureUserDetail(arrParam, arrValue);
+                }
+                finally
+                {
+                    DB.closeConnection();
+                }
 
 
                 //if no userdetail is found 
@@ -560,6 +589,10 @@ namespace RESTMelranex
                 arrResponse.Add(common_exception_msg + ex.ToString());
                 objLoginUser.Result = getAllResponse(arrResponse);
                 return objLoginUser;
+            }
+            finally
+            {
+                if (DB != null) DB.closeConnection();
             }
         }
 
