@@ -494,8 +494,14 @@ namespace RESTMelranex
                 arrValue.Add(UID);
                 DB = new DBOperation.clsSQLDBOperation(connStr);
                 DB.OpenConnection();
-                _dtblAVLProfiles = DB.storeProcedureDataTable("GETALL", arrParam, arrValue, null);
-                DB.closeConnection();
+                try
+                {
+                    _dtblAVLProfiles = DB.storeProcedureDataTable("GETALL", arrParam, arrValue, null);
+                }
+                finally
+                {
+                    DB.closeConnection();
+                }
 
                 if (_dtblAVLProfiles.Rows.Count > 0)
                 {
@@ -736,20 +742,26 @@ namespace RESTMelranex
 
                 DB = new DBOperation.clsSQLDBOperation(connStr);
                 DB.OpenConnection();
-                if (returnType == "DT")
+                try
                 {
-                    obResult = DB.storeProcedureDataTable("API_FOLDERDETAIL", arrParam, arrValue, null);
+                    if (returnType == "DT")
+                    {
+                        obResult = DB.storeProcedureDataTable("API_FOLDERDETAIL", arrParam, arrValue, null);
+                    }
+                    else
+                    {
+                        obResult = DB.storeProcedureDataset("API_FOLDERDETAIL", arrParam, arrValue, null, null, null, null);
+                    }
                 }
-                else
+                finally
                 {
-                    obResult = DB.storeProcedureDataset("API_FOLDERDETAIL", arrParam, arrValue, null, null, null, null);
+                    DB.closeConnection();
                 }
-                DB.closeConnection();
                 return obResult;
             }
             catch (Exception)
             {
-                return obResult;
+                throw;
             }
         }
 
