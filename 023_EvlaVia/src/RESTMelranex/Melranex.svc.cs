@@ -166,6 +166,7 @@ namespace RESTMelranex
                     strServerPassword = iDataTable.Rows[0]["PASSWARD"].ToString();
                     if (string.Compare(strPasswordInput, strServerPassword) != 0)
                     {
+                        Common.UserAttempt(iDataTable.Rows[0]["USERNAME"].ToString(), "Failed", "Melranex_ExternalAPI");
                         objLogin = new LoginMember();
                         arrResponse = new ArrayList();
                         arrResponse.Add("1");
@@ -174,6 +175,21 @@ namespace RESTMelranex
                         return objLogin;
                     }
                  
+                }
+
+                // two-factor authentication on: the token is given by VerifyTwoFA, after the code
+                DB = new DBOperation.clsSQLDBOperation(connStr);
+                DB.OpenConnection();
+                string getEnableSetting = Convert.ToString(DB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='2FA_ENABLE'", false));
+                DB.closeConnection();
+                if (getEnableSetting == "TRUE")
+                {
+                    objLogin = new LoginMember();
+                    arrResponse = new ArrayList();
+                    arrResponse.Add("1");
+                    arrResponse.Add("TwoFA Verification Required");
+                    objLogin.Result = getAllResponse(arrResponse);
+                    return objLogin;
                 }
 
                 //__generate unique token for login and store it in cache
@@ -355,6 +371,7 @@ namespace RESTMelranex
                     strServerPassword = iDataTable.Rows[0]["PASSWARD"].ToString();
                     if (string.Compare(strPasswordInput, strServerPassword) != 0)
                     {
+                        Common.UserAttempt(iDataTable.Rows[0]["USERNAME"].ToString(), "Failed", "Melranex_ExternalAPI");
                         objLogin1 = new LoginMember();
                         arrResponse = new ArrayList();
                         arrResponse.Add("1");
@@ -363,6 +380,21 @@ namespace RESTMelranex
                         return objLogin1;
                     }
 
+                }
+
+                // two-factor authentication on: the token is given by VerifyTwoFA, after the code
+                DB = new DBOperation.clsSQLDBOperation(connStr);
+                DB.OpenConnection();
+                string getEnableSetting = Convert.ToString(DB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='2FA_ENABLE'", false));
+                DB.closeConnection();
+                if (getEnableSetting == "TRUE")
+                {
+                    objLogin1 = new LoginMember();
+                    arrResponse = new ArrayList();
+                    arrResponse.Add("1");
+                    arrResponse.Add("TwoFA Verification Required");
+                    objLogin1.Result = getAllResponse(arrResponse);
+                    return objLogin1;
                 }
 
                 //__generate unique token for login and store it in cache
