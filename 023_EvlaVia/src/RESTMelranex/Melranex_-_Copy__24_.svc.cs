@@ -295,10 +295,11 @@ namespace RESTMelranex
             }
             catch (Exception ex)
             {
+                if (DB != null) DB.closeConnection();
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
 
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
 
                 oSearchMembers.Result = getAllResponse(arrResponse);
 
@@ -587,10 +588,11 @@ namespace RESTMelranex
             }
             catch (Exception ex)
             {
+                if (DB != null) DB.closeConnection();
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
 
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
 
                 oSearchMembers.Result = getAllResponse(arrResponse);
 
