@@ -32,6 +32,7 @@ namespace RESTMelranex
             string attachdocsID = objWfActiondetail.AttachDocuments;
             string TransID = objWfActiondetail.TransID;
             bool blSaveResult = false;
+            clsSQLDBOperation dbAction = null;
 
             API_WFInstancemaster objResultMessage = new API_WFInstancemaster();
 
@@ -50,7 +51,7 @@ namespace RESTMelranex
 
                 #endregion
 
-                DB = new clsSQLDBOperation(connStr);
+                DB = dbAction = new clsSQLDBOperation(connStr);
                 DB.OpenConnection();
                 mainmodule.ConnectionString = connStr;
                 WFInstance ObjWFInstance = new WFInstance(Convert.ToInt32(InstanceID));
@@ -183,7 +184,7 @@ namespace RESTMelranex
                                                 Pdf.SignatureText = signtext;
                                                 System.IO.File.WriteAllBytes(filepath, Pdf.ApplyDigitalSignature());
                                                 DataTable dt = DB.cmdDataTable("SELECT FILESIZE,PAGECOUNT FROM CONTAINER WHERE FILEID='" + SqlLiteral(fileid) + "'");
-                                                objCheckin.CheckIn(fileid, FileGUID, dt.Rows[0]["FILESIZE"].ToString(), Convert.ToInt32(dt.Rows[0]["PAGECOUNT"]), Resources.Resource.AppVerDigiSignature, false, true, false, UserID, "", "0", 0, "", false, false, "", false, fname[i], ClsCheckInOut.VersionSaveAs.KeepOriginal);
+                                                objCheckin.CheckIn(fileid, FileGUID, new FileInfo(filepath).Length.ToString(), Convert.ToInt32(dt.Rows[0]["PAGECOUNT"]), Resources.Resource.AppVerDigiSignature, false, true, false, UserID, "", "0", 0, "", false, false, "", false, fname[i], ClsCheckInOut.VersionSaveAs.KeepOriginal);
                                                 Common.AddSignatureLog(fileid, -1, "", dtCert.Rows[0]["CRID"].ToString());
                                                 dt.Dispose();
                                             }
@@ -315,6 +316,8 @@ namespace RESTMelranex
                                     }
                                 }
                             }
+                            // the connection the profile query left in DB, opened again above
+                            DB.closeConnection();
 
                         }
 
@@ -367,6 +370,7 @@ namespace RESTMelranex
             }
             finally
             {
+                if (dbAction != null) { dbAction.closeConnection(); DB.closeConnection(); }
                 ResponseFormat = System.ServiceModel.Web.WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
                 WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
             }
@@ -399,6 +403,13 @@ namespace RESTMelranex
                 if (objCheckAction.IsActionTaken(objWFInstance.ProcessID, objWFInstance.InstanceID))
                 {
                     string mesreturn = messages.W17;
+                    objWFInstance.Dispose();
+                    objCheckAction.Dispose();
+                    arrResponse = new ArrayList();
+                    arrResponse.Add("1");
+                    arrResponse.Add(mesreturn);
+                    objResultMessage.Result = getAllResponse(arrResponse);
+                    return objResultMessage;
                 }
                 else
                 {
@@ -457,6 +468,7 @@ namespace RESTMelranex
         {
             API_WFInstancemaster objResultMessage = new API_WFInstancemaster();
             string strTokenID = TokenID;
+            clsSQLDBOperation dbTask = null;
 
             try
             {
@@ -473,7 +485,7 @@ namespace RESTMelranex
 
                 #endregion
 
-                DB = new clsSQLDBOperation(connStr);
+                DB = dbTask = new clsSQLDBOperation(connStr);
                 DB.OpenConnection();
                 mainmodule.ConnectionString = connStr;
                 WFInstance ObjWFInstance = new WFInstance(Convert.ToInt32(InstanceID));
@@ -514,6 +526,7 @@ namespace RESTMelranex
             }
             finally
             {
+                if (dbTask != null) dbTask.closeConnection();
                 ResponseFormat = System.ServiceModel.Web.WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
                 WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat);
             }
@@ -624,6 +637,7 @@ namespace RESTMelranex
             {
                 ismanagwatch = true;
             }
+            DB.closeConnection();
             return ismanagwatch;
         }
 
