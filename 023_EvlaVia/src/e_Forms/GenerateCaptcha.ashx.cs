@@ -54,16 +54,18 @@ namespace e_Forms
             try
             {
                 System.Random objRandom = new System.Random();
-                Graphics objGraphics = Graphics.FromImage(objBMP);
+                using (Graphics objGraphics = Graphics.FromImage(objBMP))
+                {
                 objGraphics.SmoothingMode = SmoothingMode.HighQuality;
                 objGraphics.TextRenderingHint = TextRenderingHint.AntiAlias;
-                objGraphics.FillRectangle(new SolidBrush(Color.White), 0, 0, Width, Height);
+                objGraphics.FillRectangle(Brushes.White, 0, 0, Width, Height);
 
                 // The 3 degree rotation applies to everything drawn after it, so the lines and the
                 // text are all tilted together.
                 objGraphics.RotateTransform(3.0F);
 
-                Pen objPen = new Pen(Brushes.Goldenrod, 1.0F);
+                using (Pen objPen = new Pen(Brushes.Goldenrod, 1.0F))
+                {
                 // Many end points lie outside the 140 by 50 picture; GDI+ clips them, and only the
                 // visible part adds noise.
                 objGraphics.DrawLine(objPen, new Point(20, 0), new Point(50, 100));
@@ -98,9 +100,13 @@ namespace e_Forms
                 objGraphics.DrawLine(objPen, new Point(55, 30), new Point(120, 40));
                 // The text is drawn last and in a colour close to the goldenrod lines, so the
                 // noise stays visually mixed with the characters.
-                objGraphics.DrawString(Phrase, new Font("Verdana", 25), new SolidBrush(Color.FromArgb(223, 189, 117)), 0, 0);
+                using (Font objFont = new Font("Verdana", 25))
+                using (SolidBrush objTextBrush = new SolidBrush(Color.FromArgb(223, 189, 117)))
+                    objGraphics.DrawString(Phrase, objFont, objTextBrush, 0, 0);
                 
                 objGraphics.Flush();
+                }
+                }
 
                 
             }
