@@ -237,7 +237,7 @@ namespace e_Forms
                 DataRow[] rwThemes = dt.Select("THEMEID='" + ThemeID + "'");
                 if (ThemeID != "" && ThemeID.Length == 10)
                 {
-                    if (dt.Rows.Count > 0 && ThemeID != "")
+                    if (rwThemes.Length > 0 && ThemeID != "")
                     {
                         idThemesList.Value = ThemeID;
                         ThemeHTMLData = Server.HtmlDecode(rwThemes[0]["THEMEDATA"].ToString());
@@ -434,7 +434,7 @@ namespace e_Forms
                 clsSQLDBOperation con = new clsSQLDBOperation(Common.GetConnStr());
                 DataTable dt = new DataTable();
                 DataSet ds = new DataSet();
-                dt = con.cmdDataTable("SELECT PROPERTYID, PROPERTYNAME, DYNAMIC_TAGS, DATATYPE FROM PROPERTIES WHERE DATATYPE = 'UserGroup' OR DATATYPE = 'Static' OR (DATATYPE = 'TEXT' OR DATATYPE = 'DATE' OR DATATYPE = 'NUMERIC' AND PROPERTYFLAG = 1) ORDER BY PROPERTYNAME ASC");
+                dt = con.cmdDataTable("SELECT PROPERTYID, PROPERTYNAME, DYNAMIC_TAGS, DATATYPE FROM PROPERTIES WHERE DATATYPE = 'UserGroup' OR DATATYPE = 'Static' OR ((DATATYPE = 'TEXT' OR DATATYPE = 'DATE' OR DATATYPE = 'NUMERIC') AND PROPERTYFLAG = 1) ORDER BY PROPERTYNAME ASC");
                 if (dt.Rows.Count > 0)
                 {
                     ds.Tables.Add(dt);
