@@ -145,10 +145,13 @@ namespace e_Forms
 
 
                             
-                            Bitmap barCodeImg = GenerateBarcode(strWebhost, shareeFormID_Ecrypt);
-                            System.IO.MemoryStream stream = new System.IO.MemoryStream();
-                            barCodeImg.Save(stream, System.Drawing.Imaging.ImageFormat.Png);
-                            string bLink = Convert.ToBase64String(stream.ToArray());
+                            string bLink;
+                            using (Bitmap barCodeImg = GenerateBarcode(strWebhost, shareeFormID_Ecrypt))
+                            using (System.IO.MemoryStream stream = new System.IO.MemoryStream())
+                            {
+                                barCodeImg.Save(stream, System.Drawing.Imaging.ImageFormat.Png);
+                                bLink = Convert.ToBase64String(stream.ToArray());
+                            }
                             QRCode = "data:image/png;base64," + bLink;
                             upPnlShareCode.Update();
                             ScriptManager.RegisterStartupScript(this, typeof(Page), "Alert", "ShowShareWindow()", true);
@@ -345,6 +348,7 @@ namespace e_Forms
 
             Bitmap barcodeBMP = new Bitmap(barcode.Width, barcode.Height);
             barcode.DrawToBitmap(barcodeBMP, barcode.ClientRectangle);
+            barcode.Dispose();
             return barcodeBMP;
         }
 
