@@ -25,6 +25,9 @@ namespace e_Forms
                     Response.Redirect("../Default.aspx");
                 }
             }
+            catch (System.Threading.ThreadAbortException)
+            {
+            }
             catch (Exception ex)
             {
                 EvlaVia.Common.Error_Display(ex);
