@@ -34,13 +34,14 @@ namespace EvneTor
         [System.Diagnostics.DebuggerStepThrough()]
         private void InitializeComponent()
         {
+            components = new System.ComponentModel.Container();
             System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(PDFViewer));
             PdfViewer1 = new PdfViewer();
-            BarManager1 = new DevExpress.XtraBars.BarManager();
+            BarManager1 = new DevExpress.XtraBars.BarManager(components);
             PdfCommandBar1 = new DevExpress.XtraPdfViewer.Bars.PdfCommandBar();
             tbtnPDFDocSaveAS = new DevExpress.XtraBars.BarButtonItem();
             tbtnPDFDocSaveAS_1 = new DevExpress.XtraBars.BarButtonItem();
-            popmnuSaveAsOptions = new DevExpress.XtraBars.PopupMenu();
+            popmnuSaveAsOptions = new DevExpress.XtraBars.PopupMenu(components);
             btnSaveCopytoMelranex = new DevExpress.XtraBars.BarButtonItem();
             btnSaveCopytoLocalComputer = new DevExpress.XtraBars.BarButtonItem();
             tbtnPDFEditDoc = new DevExpress.XtraBars.BarButtonItem();
@@ -64,7 +65,7 @@ namespace EvneTor
             barDockControlBottom = new DevExpress.XtraBars.BarDockControl();
             barDockControlLeft = new DevExpress.XtraBars.BarDockControl();
             barDockControlRight = new DevExpress.XtraBars.BarDockControl();
-            imgViewer = new DevExpress.Utils.ImageCollection();
+            imgViewer = new DevExpress.Utils.ImageCollection(components);
             PdfExactZoomListBarSubItem1 = new DevExpress.XtraPdfViewer.Bars.PdfExactZoomListBarSubItem();
             PdfZoom10CheckItem1 = new DevExpress.XtraPdfViewer.Bars.PdfZoom10CheckItem();
             PdfZoom25CheckItem1 = new DevExpress.XtraPdfViewer.Bars.PdfZoom25CheckItem();
@@ -82,6 +83,7 @@ namespace EvneTor
             PdfSetFitVisibleZoomModeCheckItem1 = new DevExpress.XtraPdfViewer.Bars.PdfSetFitVisibleZoomModeCheckItem();
             BarButtonItem1 = new DevExpress.XtraBars.BarButtonItem();
             PdfBarController1 = new DevExpress.XtraPdfViewer.Bars.PdfBarController();
+            components.Add(PdfBarController1);
             pnlmain = new DevExpress.XtraEditors.PanelControl();
             pnlTop = new DevExpress.XtraEditors.PanelControl();
             cmdFullscreen = new DevExpress.XtraEditors.SimpleButton();
