@@ -555,11 +555,12 @@ namespace EvneTor
                     parameters.CaseSensitive = options.CaseSensitive;
                     parameters.WholeWords = options.WholeWords;
                     PdfViewer1.FindText(strSearchWord, parameters);
-                    // A new find window is created on every path load with a search word. It is
-                    // not stored in FindToolWindow, so CloseDoc and setnopreview do not hide it.
-                    PdfFindToolWindow frm = new PdfFindToolWindow(PdfViewer1);
-                    ((PdfFindControl)frm.Content).Controls[0].Controls[1].Text = strSearchWord;
-                    frm.ShowToolWindow();
+                    // The find window is stored in FindToolWindow and reused, so CloseDoc and
+                    // setnopreview hide it.
+                    if (FindToolWindow == null)
+                        FindToolWindow = new PdfFindToolWindow(PdfViewer1);
+                    ((PdfFindControl)FindToolWindow.Content).Controls[0].Controls[1].Text = strSearchWord;
+                    FindToolWindow.ShowToolWindow();
                 }
 
                 ShowHideButtons();
