@@ -7,9 +7,9 @@ namespace GdPictureComReg {
         public static void Main() {
             // Only the 32-bit pass alerts; a missing 64-bit tool is silent.
             register(false, true);
-            // IntPtr.Size is 8 only when this process runs as 64-bit, so a 32-bit process on a
-            // 64-bit system skips the 64-bit pass.
-            if (System.IntPtr.Size == 8) {
+            // IntPtr.Size is 8 when this process runs as 64-bit; PROCESSOR_ARCHITEW6432 is set when
+            // a 32-bit process runs on a 64-bit system.
+            if (System.IntPtr.Size == 8 || System.Environment.GetEnvironmentVariable("PROCESSOR_ARCHITEW6432") != null) {
                 register(true, false);
             }
         }
