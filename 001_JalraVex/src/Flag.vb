@@ -283,7 +283,7 @@ Public Class Flag
             ' RESULT. Adding another output parameter before RESULT moves these indexes.
             Me.FlagID = arrReturn(0)
             returnValue = arrReturn(1)
-            Exit Function
+            Return True
         Catch ex As Exception
             WriteLogError(LogLocation.Client, ex)
             Return False
