@@ -47,7 +47,7 @@ Partial Public Class Search : Implements ISearch, IDisposable
                                     strSearchQuery = "%" & arValues(intnIndex).Substring(1)
                                 Else
                                     ReplaceSpecialSQLCharacters(arValues(intnIndex))
-                                    strSearchQuery = strSearchQuery & " OR %" & arValues(intnIndex) & "%"
+                                    strSearchQuery = strSearchQuery & " OR %" & arValues(intnIndex).Substring(1) & "%"
                                 End If
                             Else
                                 If strSearchQuery = "" Then
@@ -136,7 +136,7 @@ Partial Public Class Search : Implements ISearch, IDisposable
                                         strSearchQuery = "%" & arValues(intnIndex).Substring(1)
                                     Else
                                         ReplaceSpecialSQLCharacters(arValues(intnIndex))
-                                        strSearchQuery = "%" & strSearchQuery & " AND %" & arValues(intnIndex) & "%"
+                                        strSearchQuery = "%" & strSearchQuery & " AND %" & arValues(intnIndex).Substring(1) & "%"
                                     End If
                                 Else
                                     If strSearchQuery = "" Then
