@@ -214,6 +214,8 @@ Public Class SignRequestMaster
                 strsql = strsql & " , EXPIRY=1, EXPIRYDATE= '" & Format(ExpiryDate, "yyyyMMdd HH:mm:ss") & "' WHERE TOKENID='" & Replace(TokenID, "'", "''") & "'"
             ElseIf Expiry = False Then
                 strsql = strsql & " , EXPIRY=0, EXPIRYDATE= NULL WHERE TOKENID='" & Replace(TokenID, "'", "''") & "'"
+            Else
+                strsql = strsql & " WHERE TOKENID='" & Replace(TokenID, "'", "''") & "'"
             End If
             objDB.cmdExecuteNonQuery(strsql, Nothing, Nothing, Nothing, Nothing)
             Return True
