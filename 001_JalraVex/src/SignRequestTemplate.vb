@@ -188,7 +188,7 @@ Public Class SignRequestTemplate
             al_ParamSize.Add(8)
 
             ' Any exception, including one from the procedure, is logged and shown only when
-            ' show_error is set, then not rethrown, so the caller gets no signal that the insert
+            ' show_error is set, then rethrown, so the caller learns that the insert
             ' failed.
             objDB.storeProcedureNonQuery("SIGNREQUEST_CREATENEWSIGNTEMPLATE", al_ParamName, al_ParamValue, al_ParamDirection, al_OutputValues,
                                              al_ParamSqlType, al_ParamSize)
@@ -196,12 +196,13 @@ Public Class SignRequestTemplate
         Catch ex As Exception
             WriteLog(ex.ToString)
             If show_error Then MsgBox(ex.ToString)
+            Throw
         End Try
     End Sub
 
     ''' <summary>
     ''' Deletes the template with the given ID. tmpid must not be Nothing, since its Length is read.
-    ''' Errors are logged, not rethrown.
+    ''' Errors are logged, then rethrown.
     ''' </summary>
     Sub DeleteSignRequestTemplate(ByVal tmpid As String)
 
@@ -225,6 +226,7 @@ Public Class SignRequestTemplate
         Catch ex As Exception
             WriteLog(ex.ToString)
             If show_error Then MsgBox(ex.ToString)
+            Throw
         End Try
     End Sub
 
@@ -274,10 +276,10 @@ Public Class SignRequestTemplate
                     ExpiryDate = Nothing
                     Expiry_Duration = -1
                 End If
-                ' When NOTIFY is DBNull, Notify keeps whatever it held before. NOTIFY and
+                ' When NOTIFY is DBNull, Notify is cleared. NOTIFY and
                 ' NOTIFYUNAMES are matched by position, so NOTIFYUNAMES needs at least as many
-                ' comma-separated entries; fewer throws, and the catch leaves the properties read
-                ' so far in place.
+                ' comma-separated entries; fewer throws, and the catch logs the error and
+                ' rethrows it.
                 If dt.Rows(0).Item("NOTIFY") IsNot DBNull.Value Then
                     Dim arr_notifyusers As String() = dt.Rows(0).Item("NOTIFY").ToString.Split(",")
                     Dim arr_notifyusernames As String() = dt.Rows(0).Item("NOTIFYUNAMES").ToString.Split(",")
@@ -296,6 +298,8 @@ Public Class SignRequestTemplate
                         End If
                     Next
                     Notify = usr
+                Else
+                    Notify = Nothing
                 End If
 
                 Message = dt.Rows(0).Item("MESSAGE").ToString
@@ -337,6 +341,7 @@ Public Class SignRequestTemplate
         Catch ex As Exception
             WriteLog(ex.ToString)
             If show_error Then MsgBox(ex.ToString)
+            Throw
         End Try
     End Sub
 
