@@ -126,7 +126,7 @@ Public Class EFormVersion
         End Set
     End Property
     ''' <summary>
-    ''' On any failure the exception is swallowed and the function falls through, returning Nothing.
+    ''' On any failure the exception is logged and the function falls through, returning Nothing.
     ''' Callers must check for Nothing before using the result.
     ''' </summary>
     Public Function getformVersionNumber(fId As String) As String
@@ -146,9 +146,10 @@ Public Class EFormVersion
 
             objDB.storeProcedureNonQuery("EFORM_GETVERSIONNO", arrQuery, arrVal, arrType, OutArrVal, OutArrType, OutArrSize)
             ' Only the first entry of OutArrVal is returned. If it is missing, the index error is
-            ' swallowed and Nothing comes back.
+            ' logged and Nothing comes back.
             Return OutArrVal(0).ToString
         Catch ex As Exception
+            WriteLogError(GalbeRio.LogLocation.DB, ex)
         End Try
     End Function
 End Class
