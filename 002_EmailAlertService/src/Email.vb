@@ -46,7 +46,8 @@ Public Class Email
             ' the timers are started.
             strLN_CULTURE = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("LNCULTURE").ToString
 
-            ' Only Turkish and German change the culture of the thread running OnStart. Any other
+            ' Only Turkish and German change the culture of the thread running OnStart and the
+            ' default culture of the other threads, timer callbacks included. Any other
             ' value keeps the default culture.
             Select Case strLN_CULTURE
 
@@ -54,11 +55,15 @@ Public Class Email
 
                     Thread.CurrentThread.CurrentCulture = New CultureInfo("tr-TR", False)
                     Thread.CurrentThread.CurrentUICulture = New CultureInfo("tr-TR", False)
+                    CultureInfo.DefaultThreadCurrentCulture = New CultureInfo("tr-TR", False)
+                    CultureInfo.DefaultThreadCurrentUICulture = New CultureInfo("tr-TR", False)
 
                 Case "de-DE" '// DEUTSCH
 
                     Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE", False)
                     Thread.CurrentThread.CurrentUICulture = New CultureInfo("de-DE", False)
+                    CultureInfo.DefaultThreadCurrentCulture = New CultureInfo("de-DE", False)
+                    CultureInfo.DefaultThreadCurrentUICulture = New CultureInfo("de-DE", False)
 
                 Case Else 'ENGLISH
 
