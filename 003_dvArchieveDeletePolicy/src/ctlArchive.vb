@@ -74,8 +74,9 @@ Public Class ctlArchive
         End Try
     End Function
     Public Sub FillArchive()
+        Dim oArchiveDelete As ArchiveDelete = Nothing
         Try
-            Dim oArchiveDelete As New ArchiveDelete
+            oArchiveDelete = New ArchiveDelete
             Dim dsArchive As DataSet
             Dim dtPDs, dtArchive As DataTable
             Dim drArchive As DataRow
@@ -165,6 +166,11 @@ Public Class ctlArchive
                 WriteLogError(LogLocation.Client, excp)
             ElseIf ControlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, excp)
+            End If
+        Finally
+            If oArchiveDelete IsNot Nothing Then
+                oArchiveDelete.Dispose()
+                oArchiveDelete = Nothing
             End If
         End Try
 
