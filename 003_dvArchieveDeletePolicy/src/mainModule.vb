@@ -90,7 +90,7 @@ Public Module mainModule
     Public Sub OptimizeMemory()
         Try
             ' Passing -1 for both sizes asks Windows to trim the process working set.
-            SetProcessWorkingSetSize(Process.GetCurrentProcess().Handle, -1, -1)
+            SetProcessWorkingSetSize(Process.GetCurrentProcess().Handle, New IntPtr(-1), New IntPtr(-1))
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
@@ -100,7 +100,7 @@ Public Module mainModule
         End Try
     End Sub
 
-    Private Declare Auto Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal procHandle As IntPtr, ByVal min As Int32, ByVal max As Int32) As Boolean
+    Private Declare Auto Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal procHandle As IntPtr, ByVal min As IntPtr, ByVal max As IntPtr) As Boolean
 
     Public Function GetNamePath(ByVal filefolderid As String, Optional ByVal stateDelete As String = "N") As String
         Dim arrPar As ArrayList
