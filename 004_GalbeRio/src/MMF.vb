@@ -80,7 +80,9 @@ Public Class SharedMMF
             Dim buffer As Byte() = ObjectToByteArray(objectData)
 
             'You can name your memory mapped file... if the file exists, it will be opened, otherwise it will be created
-            mmf = MemoryMappedFile.CreateOrOpen(GetMapName(mapname), buffer.Length)
+            Dim created As MemoryMappedFile = MemoryMappedFile.CreateOrOpen(GetMapName(mapname), buffer.Length)
+            If mmf IsNot Nothing Then mmf.Dispose()
+            mmf = created
 
             Using mma As MemoryMappedViewAccessor = mmf.CreateViewAccessor(0, buffer.Length)
                 'Write byte array to MMF
@@ -95,7 +97,9 @@ Public Class SharedMMF
 
     Public Shared Function ReadObjectFromMMF(ByVal mapmode As MapMode)
         Try
-            mmf = MemoryMappedFile.OpenExisting(GetMapName(mapmode))
+            Dim opened As MemoryMappedFile = MemoryMappedFile.OpenExisting(GetMapName(mapmode))
+            If mmf IsNot Nothing Then mmf.Dispose()
+            mmf = opened
             'Create accessor to MMF file
             Using mma As MemoryMappedViewAccessor = mmf.CreateViewAccessor()
                 'Create Byte Array with Size from Capacity of Accessor
