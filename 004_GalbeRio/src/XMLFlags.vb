@@ -261,7 +261,7 @@ Public Class XMLFlags
     Public Shared Sub ReadUserXMLSettingsold(ByVal bt As Byte())
         Try
             If File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\MelranexSB.xml") Then File.Delete(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\MelranexSB.xml")
-            ' Failures writing or loading the file end here without a log entry. The folder under
+            ' Failures writing or loading the file reach the outer handler and are logged. The folder under
             ' ApplicationData must already exist. Unlike ReadUserXMLSettings, no defaults or
             ' variable loaders run afterward.
             Try
@@ -274,6 +274,7 @@ Public Class XMLFlags
                 xmlUserSetting.XmlResolver = Nothing
                 xmlUserSetting.Load(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\MelranexSB.xml")
             Catch ex As Exception
+                Throw
             End Try
         Catch ex As Exception
             WriteLog(ex.ToString)
