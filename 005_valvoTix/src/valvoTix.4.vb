@@ -322,7 +322,7 @@ Partial Public Class valvoTix
                 Exit Sub
             End If
 
-            Dim saveFile As New SaveFileDialog()
+            Using saveFile As New SaveFileDialog()
             saveFile.DefaultExt = "pdf"
             saveFile.Filter = "PDF Files|*.pdf"
 
@@ -349,7 +349,7 @@ Partial Public Class valvoTix
                 XtraMessageBox.Show(My.Resources.EX1, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Information)
 
             End If
-            saveFile.Dispose()
+            End Using
         Catch ex As Exception
             WriteLogError(LogLocation.eventLog, ex)
         End Try
