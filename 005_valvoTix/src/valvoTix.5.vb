@@ -36,7 +36,7 @@ Partial Public Class valvoTix
             End If
 
 
-            Dim saveFileDialog As New SaveFileDialog()
+            Using saveFileDialog As New SaveFileDialog()
             saveFileDialog.DefaultExt = "pdf"
             saveFileDialog.Filter = "PDF Files|*.pdf"
             saveFileDialog.FileName = GetVersionAppendFileName()
@@ -67,7 +67,7 @@ Partial Public Class valvoTix
                 XtraMessageBox.Show(My.Resources.EX1, GalbeRio.ModMain.strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
 
-            saveFileDialog.Dispose()
+            End Using
 
         Catch ex As Exception
             WriteLogError(GalbeRio.ModMain.LogLocation.ExceptionLogs, ex)
@@ -397,6 +397,8 @@ Partial Public Class valvoTix
         Try
 
             If strText = "" Then Exit Sub
+
+            If LastPDFString <> strText Then Occurrence = 1
 
             lastPgSrch = gdPDFViewer.CurrentPage
 
