@@ -187,7 +187,7 @@ Partial Public Class valvoTix
                 DevExpress.XtraEditors.XtraMessageBox.Show(My.Resources.Resources.A49, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
-            Dim dlg As New SaveFileDialog
+            Using dlg As New SaveFileDialog
             dlg.DefaultExt = "pdf"
             dlg.Filter = "PDF Files|*.pdf"
             dlg.FileName = GetVersionAppendFileName()
@@ -206,8 +206,11 @@ Partial Public Class valvoTix
                 ' Extents are recalculated just before the image is handed to the PDF exporter.
                 CadViewerControl.Image.GetExtents()
                 Dim exp As New CADImport.Export.CADToPDF(CadViewerControl.Image)
-                exp.SaveToFile(ExportPath)
-                exp.Dispose()
+                Try
+                    exp.SaveToFile(ExportPath)
+                Finally
+                    exp.Dispose()
+                End Try
                 ' The audit event is raised only after SaveToFile returns. A failed write goes to
                 ' the Catch and is not audited.
                 Dim auditEventArgs As New AuditEventArg
@@ -218,7 +221,7 @@ Partial Public Class valvoTix
 
                 DevExpress.XtraEditors.XtraMessageBox.Show(My.Resources.Resources.EX1, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
-            dlg.Dispose()
+            End Using
 
 
         Catch ex As Exception
