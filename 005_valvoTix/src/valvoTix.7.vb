@@ -131,9 +131,9 @@ Partial Public Class valvoTix
                 Exit Sub
             End If
 
-            Dim dlg As New SaveFileDialog
+            Using dlg As New SaveFileDialog
             Dim sFileExtension As String = Path.GetExtension(FileName)
-            dlg.Filter = sFileExtension.Substring(1).ToUpper(Cl_En) & " files (*" & sFileExtension & ")|*" & sFileExtension
+            dlg.Filter = If(sFileExtension.Length > 1, sFileExtension.Substring(1).ToUpper(Cl_En) & " files (*" & sFileExtension & ")|*" & sFileExtension, "All files (*.*)|*.*")
             dlg.FileName = Path.GetFileName(FileName)
             If dlg.ShowDialog() = DialogResult.OK Then
                 ExportPath = dlg.FileName
@@ -160,7 +160,7 @@ Partial Public Class valvoTix
 
 
             End If
-            dlg.Dispose()
+            End Using
 
         Catch ex As Exception
             WriteLogError(, ex)
