@@ -126,8 +126,8 @@ Partial Public Class dvEForms
                         row("ISATTACHMENT") = docForm.IsAttachment
                         row("ATTACHMENTOPP") = docForm.AttachOpp
                         row("ATTACHMENTSIZE") = docForm.AttachmentSize
-                        row("PROPERTYID") = docForm.selectedSizeIndex
-                        row("SIZE") = ""
+                        row("PROPERTYID") = ""
+                        row("SIZE") = docForm.selectedSizeIndex
                     Else
                         Exit Sub
                     End If
