@@ -154,7 +154,9 @@ Partial Public Class dvEForms
                     fdWordTemplate.Filter = "Image files|*.bmp;*.jpg;*.jpeg;*.png;*.ico"
                     If fdWordTemplate.ShowDialog() = Windows.Forms.DialogResult.OK Then
                         ' Image.FromFile keeps the file open for as long as the image exists.
+                        Dim oldLogo As System.Drawing.Image = picLogo.Image
                         picLogo.Image = System.Drawing.Image.FromFile(fdWordTemplate.FileName)
+                        If oldLogo IsNot Nothing Then oldLogo.Dispose()
                     End If
                     ' This also runs when the dialog is cancelled.
                     picLogo.Refresh()
