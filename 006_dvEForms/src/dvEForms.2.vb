@@ -217,8 +217,8 @@ Partial Public Class dvEForms
     End Sub
 
     Private Sub fillCategory()
-        ' Any failure here is swallowed; the category list keeps its previous state and nothing is
-        ' logged or shown.
+        ' Any failure here is logged; the category list keeps its previous state and the error is
+        ' shown only when show_error is set.
         Try
             Dim dtCategory As New DataTable
             dtCategory = objDB.cmdDataTable("SELECT CATEGORYID,CATEGORYNAME FROM EFORM_CATEGORY")
@@ -242,7 +242,8 @@ Partial Public Class dvEForms
                 lkpCategory.Properties.PopupWidth = 50
             End If
         Catch ex As Exception
-
+            WriteLogServer(ex.ToString)
+            If show_error Then MessageBox.Show(ex.ToString)
         End Try
 
     End Sub
