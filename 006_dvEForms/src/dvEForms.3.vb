@@ -9,7 +9,7 @@ Partial Public Class dvEForms
 
     ''' <summary>
     ''' Loads the saved form named by _FormID into every editor. Table 0 row 0 holds the form and
-    ''' table 1 holds its version history. Any exception ends the load silently, so every step after
+    ''' table 1 holds its version history. Any exception is logged and ends the load, so every step after
     ''' the failing one is skipped, including the version history.
     ''' </summary>
     Private Sub fillDetailsInEditMode()
@@ -64,9 +64,8 @@ Partial Public Class dvEForms
             End If
 
 
-            ' This cast runs before DOCTYPE is read, so a DBNull template throws here and ends the
-            ' whole load.
-            Dim arrtemplate As Byte() = DirectCast(ds.Tables(0).Rows(0).Item("DOCTEMPLATE"), Byte())
+            ' A DBNull template gives Nothing here. Only the WORD and EXCEL branches below use it.
+            Dim arrtemplate As Byte() = TryCast(ds.Tables(0).Rows(0).Item("DOCTEMPLATE"), Byte())
 
             docSelectType = ds.Tables(0).Rows(0).Item("DOCTYPE").ToString
             ' Any type other than WORD or EXCEL leaves both editors as they were and turns the
@@ -150,11 +149,20 @@ Partial Public Class dvEForms
             dtChild.Rows.Clear()
             dtMaster.Rows.Clear()
             Dim dtDetails As DataTable = Nothing
-            ' A failed deserialization leaves dtDetails as Nothing. The loop below then throws, so
-            ' the field tables and version history stay empty.
+            ' A failed deserialization is logged and leaves an empty table, so the field tables
+            ' stay empty and the version history still loads.
             Try
                 dtDetails = deserializeTable(ds.Tables(0).Rows(0).Item("TABLEDETAIL"))
             Catch ex As Exception
+                If ControlUseAt = UseAt.Client Then
+                    WriteLogError(LogLocation.Client, ex)
+                ElseIf ControlUseAt = UseAt.Server Then
+                    WriteLogError(LogLocation.Server, ex)
+                End If
+                If show_error Then
+                    MessageBox.Show(ex.ToString)
+                End If
+                dtDetails = New DataTable
             End Try
             ' Three passes over the same rows. Headers go to dtMaster. TABLE values are replaced
             ' by MyItem objects. Then every non-header row is imported into dtChild. The
@@ -215,6 +223,14 @@ Partial Public Class dvEForms
             Next
             dtVersionNotes.AcceptChanges()
         Catch ex As Exception
+            If ControlUseAt = UseAt.Client Then
+                WriteLogError(LogLocation.Client, ex)
+            ElseIf ControlUseAt = UseAt.Server Then
+                WriteLogError(LogLocation.Server, ex)
+            End If
+            If show_error Then
+                MessageBox.Show(ex.ToString)
+            End If
         End Try
     End Sub
 
@@ -301,7 +317,7 @@ Partial Public Class dvEForms
             _ConString = Value
             OpenConnection(Value)
 
-            If Not Value = "" Then
+            If Not Value = "" AndAlso Not objDB Is Nothing Then
                 dtProfiles = objDB.cmdDataTable("SELECT PROFILEID, PROFILENAME FROM PROFILE")
             End If
         End Set
@@ -425,12 +441,12 @@ Partial Public Class dvEForms
                         Next
                     Next
                 End If
-                previousProfile = CType(sender, LookUpEdit).EditValue.ToString
+                previousProfile = Convert.ToString(CType(sender, LookUpEdit).EditValue)
             End If
 
             ' When objDB is set, previousProfile already holds the new profile here, so this pass
-            ' removes one matching row per property of the newly selected profile.
-            If Not previousProfile = "" Then
+            ' runs only for a previous profile that differs from the newly selected one.
+            If Not previousProfile = "" AndAlso Not previousProfile = Convert.ToString(CType(sender, LookUpEdit).EditValue) Then
                 dtProperties = objDB.cmdDataTable("SELECT PROPERTYNAME, DATATYPE,P.PROPERTYID FROM PROPERTIES P INNER JOIN PROFILEPROPERTIES PP ON P.PROPERTYID = PP.PROPERTYID WHERE PP.PROFILEID = '" & previousProfile.Replace("'", "''") & "'")
                 For iRow As Integer = 0 To dtProperties.Rows.Count - 1
                     For iChild As Integer = 0 To dtChild.Rows.Count - 1
@@ -443,7 +459,7 @@ Partial Public Class dvEForms
 
             End If
 
-            previousProfile = CType(sender, LookUpEdit).EditValue.ToString
+            previousProfile = Convert.ToString(CType(sender, LookUpEdit).EditValue)
 
 
         Catch ex As Exception
