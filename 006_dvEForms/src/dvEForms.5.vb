@@ -73,10 +73,9 @@ Partial Public Class dvEForms
                 If SpreadsheetControl1.IsCellEditorActive Then
                     Dim t As TextBox = FindTextBox(SpreadsheetControl1.Controls)
                     If t IsNot Nothing Then
-                        ' Only a selection longer than one character is replaced. With a
-                        ' one-character selection the placeholder goes in at SelectionStart and
-                        ' the selected character stays.
-                        If (t.SelectionLength > 1) Then
+                        ' Any non-empty selection is replaced. With no selection the placeholder
+                        ' goes in at SelectionStart.
+                        If (t.SelectionLength > 0) Then
                             t.SelectedText = t.SelectedText.Replace(t.SelectedText, "<<" & e.Item.Caption & ">>")
                             SpreadsheetControl1.CloseCellEditor(DevExpress.XtraSpreadsheet.CellEditorEnterValueMode.Default)
                         Else
@@ -271,6 +270,7 @@ Partial Public Class dvEForms
 
             DynamicMenu.AddItem(barfldMenu)
             barDate.ItemLinks.Clear()
+            RemoveHandler barFolderSep.ItemClick, AddressOf barItemSelect
             AddHandler barFolderSep.ItemClick, AddressOf barItemSelect
             DynamicMenu.AddItem(barDate)
 
