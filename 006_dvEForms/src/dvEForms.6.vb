@@ -70,10 +70,9 @@ Partial Public Class dvEForms
                 Dim new_text2 As String = content.Substring(match.Index, content.Length - match.Index)
                 Dim pos1 As Integer = new_text2.IndexOf(">")
                 ' The pos1 + 2 skips the ">" and the character after it. If ">" is the last
-                ' character, Substring throws, and the catch below logs the error and returns
-                ' Nothing. If no ">" follows the match, pos1 is -1 and only the first character of
-                ' the match is dropped.
-                Dim new_text3 As String = new_text2.Substring(pos1 + 2, new_text2.Length - pos1 - 2)
+                ' character, nothing follows the replaced value. If no ">" follows the match, pos1
+                ' is -1 and only the first character of the match is dropped.
+                Dim new_text3 As String = If(pos1 + 2 <= new_text2.Length, new_text2.Substring(pos1 + 2, new_text2.Length - pos1 - 2), "")
                 Return new_text1 + cValue + new_text3
             Else
                 ' With no match, the value is appended to the end instead of being inserted.
