@@ -61,20 +61,21 @@ Partial Public Class dvEForms
             Dim blnFlag As Boolean
             ' The dialog gets 0 for a new form and 1 otherwise, the same convention used for MODE
             ' below.
-            Dim fVerion As New frmVersion(IIf((Mode = FormOpenMode.NewMode), 0, 1), previousVersionNo, "")
-            ' Cancelling the version dialog ends the save before anything is written.
-            If fVerion.ShowDialog(Me.FindForm()) = Windows.Forms.DialogResult.OK Then
-                blnFlag = fVerion.blnCreateVersion
-                If blnFlag = True Then
-                    strVersionNote = fVerion.versionNote
-                    strVersionNo = fVerion.versionNo
+            Using fVerion As New frmVersion(IIf((Mode = FormOpenMode.NewMode), 0, 1), previousVersionNo, "")
+                ' Cancelling the version dialog ends the save before anything is written.
+                If fVerion.ShowDialog(Me.FindForm()) = Windows.Forms.DialogResult.OK Then
+                    blnFlag = fVerion.blnCreateVersion
+                    If blnFlag = True Then
+                        strVersionNote = fVerion.versionNote
+                        strVersionNo = fVerion.versionNo
+                    Else
+                        strVersionNote = previousVersionNotes
+                        strVersionNo = previousVersionNo
+                    End If
                 Else
-                    strVersionNote = previousVersionNotes
-                    strVersionNo = previousVersionNo
+                    Exit Sub
                 End If
-            Else
-                Exit Sub
-            End If
+            End Using
 
             ' These are parallel lists. Every field adds exactly one entry to the name, value,
             ' allow-null, data type and length lists, so the same index refers to the same column.
@@ -455,6 +456,7 @@ Partial Public Class dvEForms
                 ' Tag keeps the ID path for saving, while Text shows the readable path.
                 btnDestFolder.Tag = fOpenVault.arrIDPath(0).ToString
             End If
+            fOpenVault.Dispose()
             ' Moving the caret to the end keeps the tail of a long path visible.
             btnDestFolder.SelectionLength = 0
             btnDestFolder.SelectionStart = btnDestFolder.Text.Length
