@@ -187,7 +187,7 @@ Partial Public Class dvEForms
                 mandateField.Caption = "Robin"
                 mandateField.Name = "chkmandateField"
                 mandateField.Images = imgProfProp
-                mandateField.CheckStyle = CheckStyles.Style3D
+                mandateField.CheckStyle = CheckStyles.UserDefined
                 ' The first image in imgProfProp marks the checked state.
                 mandateField.ImageIndexChecked = 0
                 e.RepositoryItem = mandateField
