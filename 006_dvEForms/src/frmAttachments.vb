@@ -121,7 +121,12 @@ Public Class frmAttachments
                 txtExtensions.Text = Extensions
                 chkAppendtoPDF.Checked = AppendToPDF
                 chkAttachmentSize.Checked = IsAttachment
-                cmbOperator.Text = AttachOpp
+                Dim oppIndex As Integer
+                If Integer.TryParse(AttachOpp, oppIndex) Then
+                    cmbOperator.SelectedIndex = oppIndex
+                Else
+                    cmbOperator.Text = AttachOpp
+                End If
                 txtAttachSize.Text = AttachmentSize
                 chkMandatoryField.Checked = isMandatory
             End If
