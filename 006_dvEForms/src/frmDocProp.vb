@@ -31,7 +31,7 @@ Public Class frmDocProp
         ' upper-case control names.
         selectedcontrol = tag.ToString.Split("♠"c).First.ToUpper
         mode = m
-        If tag <> "MEMOTEXTBOX" Then
+        If selectedcontrol <> "MEMOTEXTBOX" Then
             Me.txtFieldName.Text = text
         End If
 
