@@ -97,6 +97,10 @@ Public Class frmIndexProp
                 ' constructor.
                 If selectedcontrol = "STATIC" Then
                     cmbValues.Text = value
+                ElseIf selectedcontrol = "NUMERIC" Then
+                    spinValue.Text = value
+                ElseIf selectedcontrol = "DATE" Then
+                    dtValue.Text = value
                 Else
                     txtValue.Text = value
                 End If
