@@ -99,13 +99,13 @@ Public Class frmItems
                     cmbValue.Visible = True
                     chkValue.Visible = False
                     dtDateValue.Visible = False
-                    txtFieldValues.Text = ControlProp
+                    txtFieldValues.Text = ControlProp.Replace("&&", "&")
                     cmbValue.Text = defaultValue
                     FillFields()
                 ElseIf selectedcontrol = "TEXTBOX" Or selectedcontrol = "READONLYLABEL" Then
                     cmbValue.Enabled = False
                     chkValue.Enabled = False
-                    cmbValue.Visible = True
+                    cmbValue.Visible = False
                     chkValue.Visible = False
                     txtDefaultValue.Visible = True
                     dtDateValue.Visible = False
@@ -251,13 +251,15 @@ Public Class frmItems
                     caption = txtFieldName.Text.Trim()
                     ControlProp = txtFieldValues.Text.Trim()
                     Hint = txtHint.Text.Trim()
-                    ' Attachment options are reset to blank or false on every save. Hint is
+                    ' Attachment options are reset to blank or false when a field is created. Hint is
                     ' assigned again below for all types.
-                    Extensions = ""
-                    AppendToPDF = False
-                    IsAttachment = False
-                    AttachOpp = ""
-                    AttachmentSize = ""
+                    If mode = 0 Then
+                        Extensions = ""
+                        AppendToPDF = False
+                        IsAttachment = False
+                        AttachOpp = ""
+                        AttachmentSize = ""
+                    End If
                 ElseIf selectedcontrol = "DATE" Then
                     caption = txtFieldName.Text.Trim()
                     ' A date field stores the same date text as both its property and its default.
