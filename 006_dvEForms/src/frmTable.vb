@@ -85,7 +85,7 @@ Public Class frmTable
                 txtRow.Select()
                 Exit Sub
             End If
-            If txtCol.Text = "0" Then
+            If Val(txtCol.Text) <= 0 Then
                 XtraMessageBox.Show(Me, My.Resources.ZeroColumn, GalbeRio.ModMain.strGalbeRioTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 txtCol.Select()
                 Exit Sub
@@ -98,11 +98,13 @@ Public Class frmTable
             Dim dtGrid As New DataTable
 
             ' Val turns the digit text into a count; for "3" the loop runs 0 To 2 and adds three
-            ' columns. The empty and "0" checks above run first.
+            ' columns. The empty and zero-or-less checks above run first.
+            If dt.Rows.Count < Val(txtCol.Text) Then
+                txtCol_Validated(txtCol, EventArgs.Empty)
+            End If
             For i As Integer = 0 To Val(txtCol.Text) - 1
-                ' Header names come from the rows of dt, one row per column. dt must hold at least
-                ' as many rows as the column count. Otherwise Rows(i) throws, the catch logs it
-                ' and the dialog stays open.
+                ' Header names come from the rows of dt, one row per column. The check above
+                ' rebuilds dt when it holds fewer rows than the column count.
                 dtGrid.Columns.Add(dt.Rows(i).Item(0).ToString)
             Next
 
@@ -163,7 +165,7 @@ Public Class frmTable
         Try
             Dim mi As New CustomEditor.MyItem
             mi.dtGrid = dt
-            mi.showColHeader = False
+            mi.showColHeader = chkShowHeader.Checked
 
             mi.Edittable = chkShowHeader.Checked
             EditorContent1.EditValue = mi
