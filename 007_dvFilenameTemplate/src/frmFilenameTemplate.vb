@@ -427,6 +427,9 @@ Public Class frmFilenameTemplate
                 End If
             End If
             SMode = SaveMode.Edit
+            ' The entry may still hold the dialog's profile or an Add's cleared name, so it is
+            ' filled from the focused row that Save updates.
+            gvFileTemplate_FocusedRowChanged(gvFileTemplate, Nothing)
             Me.pnlEntry.Enabled = True
             Me.gdFileTemplate.Enabled = False
             Me.btnSave.Enabled = True
