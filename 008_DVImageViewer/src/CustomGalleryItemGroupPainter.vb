@@ -93,7 +93,7 @@ Public Class CustomGalleryItemGroupPainter
                             End If
                         Else
                             '其他行
-                            For k As Integer = 0 To viewInfo.Items.Count - 1
+                            For k As Integer = j To j
                                 '如果下一个的位置不再它中央，那么处理
                                 If viewInfo.Items(i).Bounds.Y <> viewInfo.Items(k).Bounds.Y Then
                                     ' Centred X is ImageClientBounds.X plus half the spare
