@@ -182,10 +182,10 @@ Public Class DVViewer
             Return _ReadOnly
         End Get
         Set(ByVal value As Boolean)
-            ' Setting True stores False and turns off dropping. The getter returns the stored
-            ' flag, not the value last assigned.
-            _ReadOnly = Not value
-            mainGallery.AllowDrop = _ReadOnly
+            ' Setting True stores True and turns off dropping. The getter returns the stored
+            ' flag.
+            _ReadOnly = value
+            mainGallery.AllowDrop = Not _ReadOnly
         End Set
     End Property
     Public Property Transparancy() As Int16
@@ -1458,7 +1458,7 @@ Public Class DVViewer
                     gr = mainGallery.RectangleToScreen(itemViewInfo.ImageContentBounds)
                     scItemB = sen.RectangleToClient(gr)
                     e.Graphics.DrawRectangle(pnPage, scItemB)
-                    e.Graphics.DrawRectangle(New Pen(Brushes.White, 1), New Rectangle(scItemB.X, scItemB.Y, scItemB.Width, scItemB.Height))
+                    e.Graphics.DrawRectangle(Pens.White, New Rectangle(scItemB.X, scItemB.Y, scItemB.Width, scItemB.Height))
                 Else
                     gr = mainGallery.RectangleToScreen(itemViewInfo.ImageContentBounds)
                     scItemB = sen.RectangleToClient(gr)
@@ -1778,7 +1778,7 @@ Public Class DVViewer
             ptr = Marshal.AllocHGlobal(Marshal.SizeOf(tmp))
             Marshal.StructureToPtr(tmp, ptr, True)
             ico = CreateIconIndirect(ptr)
-            DestroyIcon(ptr)
+            Marshal.FreeHGlobal(ptr)
             ' CreateIconIndirect keeps its own copies of the bitmaps. The two HBITMAPs from
             ' GetHbitmap are deleted here so GDI handles do not pile up.
             DeleteObject(tmp.hbmMask)
@@ -1818,8 +1818,13 @@ Public Class DVViewer
             Dim itemViewInfo As GalleryItemViewInfo = GetItemViewInfo(item)
             Dim scItemB As Rectangle
             scItemB = mainGallery.RectangleToScreen(itemViewInfo.ImageContentBounds)
-            Dim NewImage As Bitmap = Copy(CreateItemImage(item), scItemB, IsMultiSelectedPage)
-            CurImage = NewImage
+            Using itemImage As Image = CreateItemImage(item)
+                Dim NewImage As Bitmap = Copy(itemImage, scItemB, IsMultiSelectedPage)
+                If CurImage IsNot Nothing Then
+                    CurImage.Dispose()
+                End If
+                CurImage = NewImage
+            End Using
         Catch ex As Exception
             WriteLog(ex.ToString)
             If show_error Then
@@ -1917,10 +1922,15 @@ Public Class DVViewer
             ' change.
             If _gEffect <> value Then
                 _gEffect = value
+                Dim oldcur As Cursor = newcur
                 If _gEffect = eEffect.Move Then
                     newcur = CreateCursor(ImageTransp(CurImage), True)
                 Else
                     newcur = CreateCursor(ImageTransp(CurImage), False)
+                End If
+                If oldcur IsNot Nothing Then
+                    DestroyIcon(oldcur.Handle)
+                    oldcur.Dispose()
                 End If
             End If
         End Set
@@ -2224,7 +2234,7 @@ Public Class DVViewer
                             If checkeditems.Count > 0 AndAlso checkeditems.Count = 1 Then
                                 Dim thisIndex As Int32 = DirectCast(selectedGroup(selectedGroup.Count - 1), GalleryItemGroup).Items.IndexOf(checkeditems(0))
                                 NextOrderId = DirectCast(DirectCast(selectedGroup(selectedGroup.Count - 1), GalleryItemGroup).Items(thisIndex).Tag, PageDetails).OrderId
-                                If thisIndex - 1 = 0 Then
+                                If thisIndex - 1 < 0 Then
                                     PrevOrderId = NextOrderId - 1
                                 ElseIf thisIndex = 0 Then
                                     PrevOrderId = NextOrderId - 1
@@ -2314,7 +2324,9 @@ Public Class DVViewer
                             Select Case pasteselection.blnMerge
                                 Case "Merge"
                                     pasteDocId = DirectCast(DirectCast(selectedGroup(selectedGroup.Count - 1), GalleryItemGroup).Tag, DocDetails).DocId
-                                    PrevOrderId = DirectCast(DirectCast(selectedGroup(selectedGroup.Count - 1), GalleryItemGroup).Items(DirectCast(selectedGroup(selectedGroup.Count - 1), GalleryItemGroup).Items.Count - 1).Tag, PageDetails).OrderId
+                                    If DirectCast(selectedGroup(selectedGroup.Count - 1), GalleryItemGroup).Items.Count > 0 Then
+                                        PrevOrderId = DirectCast(DirectCast(selectedGroup(selectedGroup.Count - 1), GalleryItemGroup).Items(DirectCast(selectedGroup(selectedGroup.Count - 1), GalleryItemGroup).Items.Count - 1).Tag, PageDetails).OrderId
+                                    End If
                                     NextOrderId = PrevOrderId + 1
                                 Case "After"
                                     ' After places the documents between the selected document's
@@ -2328,7 +2340,7 @@ Public Class DVViewer
                                         NextOrderId = DirectCast(mainGallery.Gallery.Groups(grpid + 1).Tag, DocDetails).OrderId
                                     End If
                                 Case "Before"
-                                    If grpid = 0 Or grpid + 1 = mainGallery.Gallery.Groups.Count Then
+                                    If grpid = 0 Then
                                         NextOrderId = DirectCast(mainGallery.Gallery.Groups(grpid).Tag, DocDetails).OrderId
                                         PrevOrderId = NextOrderId - 1
                                     Else
@@ -2343,6 +2355,7 @@ Public Class DVViewer
                             selectedPages = ds.Tables(ChildTableName).Clone
                             selectedPages.DefaultView.Sort = PageOrderFieldName
 
+                            Dim DocOrderId As Double = PrevOrderId
                             ' Clipboard documents are handled one at a time. selectedPages is
                             ' emptied first, so pages from the previous document are not pasted
                             ' again.
@@ -2358,7 +2371,8 @@ Public Class DVViewer
                                     pasteDocId = newDocID
                                     Dim newrow = ds.Tables(MasterTableName).NewRow
                                     newrow(MasterTablePKName) = pasteDocId
-                                    newrow(DocOrderFieldName) = PrevOrderId + interval
+                                    DocOrderId += interval
+                                    newrow(DocOrderFieldName) = DocOrderId
                                     newrow(DocFieldName) = Documentname
                                     ds.Tables(MasterTableName).Rows.Add(newrow)
                                     ds.Tables(MasterTableName).AcceptChanges()
@@ -2425,8 +2439,10 @@ Public Class DVViewer
                                 dtCopyPaste.Clear()
                             End If
                             CallFocuseChangeEvent()
+                            ' The event reports newDocID, not a Merge target: the host counts its next document
+                            ' id on from it (013 sylaLin_PasteOperationPerformed).
                             RaiseEvent PasteOperationPerformed(newDocID)
-                            FillGallery(SelectDocPosition.Custom, newDocID)
+                            FillGallery(SelectDocPosition.Custom, pasteDocId)
                         End If
                     End If
                 End If
