@@ -114,9 +114,8 @@ Public Class ThumbnailHelper
 
     Public Function CalculateMD5Hash(ByVal input As String) As String
         Dim md5 As MD5 = MD5.Create()
-        ' ASCII turns every non-ASCII character into "?", so paths that differ only in such
-        ' characters get the same key.
-        Dim inputBytes As Byte() = Encoding.ASCII.GetBytes(input)
+        ' UTF-8 keeps every character distinct, and ASCII-only paths give the same bytes as before.
+        Dim inputBytes As Byte() = Encoding.UTF8.GetBytes(input)
         Dim hash As Byte() = md5.ComputeHash(inputBytes)
         Dim sb As New StringBuilder()
         For i As Integer = 0 To hash.Length - 1
