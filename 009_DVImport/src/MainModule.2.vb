@@ -488,6 +488,7 @@ Partial Public Module MainModule
         Dim resImgID As Integer
         Dim ms As MemoryStream = New MemoryStream()
         Dim _FileByteArray() As Byte
+        Dim bmp As Bitmap = Nothing
         Try
             Dim licenseManager As New GdPicture10.LicenseManager()
             Dim RegisterOK As GdPicture10.GdPictureStatus = licenseManager.RegisterKEY("YOUR_GDPICTURE_LICENSE_KEY")
@@ -498,14 +499,13 @@ Partial Public Module MainModule
             pdfImage.SelectPage(intCurrPage)
             resImgID = pdfImage.GetPageThumbnail(WT, HT, Color.Transparent)
             ' A result of 0 means no thumbnail was made. The method then returns Nothing and
-            ' leaves intPageCount as the caller passed it, but the image ID is still released
-            ' below.
+            ' leaves intPageCount as the caller passed it; the document is still closed below.
             If resImgID Then
-                Dim bmp As Bitmap = New Bitmap(imgGDThumb.GetBitmapFromGdPictureImage(resImgID))
+                bmp = New Bitmap(imgGDThumb.GetBitmapFromGdPictureImage(resImgID))
                 bmp.Save(ms, ImageFormat.Png)
                 ' The PNG is saved, then the stream is rewound to 0 before reading, because Save
                 ' leaves the position at the end of the stream.
-                ReDim _FileByteArray(ms.Length)
+                ReDim _FileByteArray(Convert.ToInt32(ms.Length) - 1)
                 ms.Position = 0
                 ms.Read(_FileByteArray, 0, Convert.ToInt32(ms.Length))
                 ms.Close()
@@ -513,12 +513,17 @@ Partial Public Module MainModule
                 bmp.Dispose()
                 intPageCount = pdfImage.GetPageCount
             End If
-            imgGDThumb.ReleaseGdPictureImage(resImgID)
-            pdfImage.CloseDocument()
             Return _FileByteArray
         Catch ex As Exception
             WriteLog(ex.ToString)
             If show_error = True Then MsgBox(ex.ToString)
+        Finally
+            If bmp IsNot Nothing Then bmp.Dispose()
+            ms.Dispose()
+            If resImgID <> 0 Then imgGDThumb.ReleaseGdPictureImage(resImgID)
+            pdfImage.CloseDocument()
+            imgGDThumb.Dispose()
+            pdfImage.Dispose()
         End Try
     End Function
 End Module
