@@ -23,9 +23,10 @@ Partial Public Module MainModule
     ''' </summary>
     Dim blndvtablefound As Boolean
     Public Function stampRichEditDoc(ByVal strfilepath As String, ByVal id As String, ByVal saveas As Integer) As String
+        Dim server As RichEditDocumentServer = Nothing
         Try
             Dim blnstampfooter As Boolean = False
-            Dim server As New RichEditDocumentServer
+            server = New RichEditDocumentServer
             server.LoadDocument(strfilepath)
             Dim footerkind As FooterType = HasFooter_DocFile(server)
             ' Only the first section's headers and footers are edited.
@@ -209,8 +210,9 @@ Partial Public Module MainModule
                         footer = sec.BeginUpdateFooter(HeaderFooterType.Even)
                     ElseIf iAutoStampPages = 1 Then
                         ' The first-page footer was already stamped above, so the common block is
-                        ' skipped. In this case the dvStamp property is not rewritten.
+                        ' skipped. The dvStamp property is rewritten here instead.
                         blnstampfooter = True
+                        server.Document.CustomProperties("dvStamp") = "<dv>" & strstamptext & "</dv>"
                     ElseIf iAutoStampPages = 2 Then
                         sec.DifferentFirstPage = True
                         server.Document.DifferentOddAndEvenPages = True
@@ -275,7 +277,9 @@ Partial Public Module MainModule
                         Dim preheader1 As SubDocument = sec.BeginUpdateHeader(HeaderFooterType.First)
                         ' Copies the primary header into the new first-page header so the first
                         ' page keeps its header once DifferentFirstPage is on.
-                        preheader1.InsertDocumentContent(preheader1.Range.Start, header.Range, InsertOptions.KeepSourceFormatting)
+                        If Not header Is Nothing Then
+                            preheader1.InsertDocumentContent(preheader1.Range.Start, header.Range, InsertOptions.KeepSourceFormatting)
+                        End If
                         sec.EndUpdateHeader(preheader1)
                         footer = sec.BeginUpdateFooter(HeaderFooterType.First)
                     ElseIf iAutoStampPages = 2 Then
@@ -328,6 +332,7 @@ Partial Public Module MainModule
         Catch ex As Exception
             ' On failure nothing is assigned, so the function returns Nothing and the file may be
             ' unsaved.
+            If Not server Is Nothing Then server.Dispose()
             If show_error = True Then
                 MsgBox(ex.ToString)
             End If
@@ -475,8 +480,10 @@ Partial Public Module MainModule
                         existinstamptext = strstamp.Substring(firstIndx, lastIndx - firstIndx)
                         Dim hopt As DevExpress.Spreadsheet.WorksheetHeaderFooterOptions = xlstmp.HeaderFooterOptions
                         ' The flags are switched so that the odd, first and even footers can all
-                        ' be edited. Afterwards every processed sheet has DifferentOddEven True
-                        ' and DifferentFirst False, whatever it had before.
+                        ' be edited. Afterwards each processed sheet gets back the settings it
+                        ' had before.
+                        Dim blnoddeven As Boolean = hopt.DifferentOddEven
+                        Dim blnfirst As Boolean = hopt.DifferentFirst
                         hopt.DifferentOddEven = False
                         ' String.Replace removes every occurrence, unlike the document path, which
                         ' removes only the last. An empty stamp between the tags makes Replace
@@ -497,6 +504,8 @@ Partial Public Module MainModule
                         hopt.EvenFooter.Left = hopt.EvenFooter.Left.Replace(existinstamptext, "")
                         hopt.EvenFooter.Right = hopt.EvenFooter.Right.Replace(existinstamptext, "")
                         hopt.EvenFooter.Center = hopt.EvenFooter.Center.Replace(existinstamptext, "")
+                        hopt.DifferentOddEven = blnoddeven
+                        hopt.DifferentFirst = blnfirst
                     End If
                 Next
             End If
