@@ -302,8 +302,9 @@ Partial Public Module MainModule
     ''' </summary>
     Public Function ShowMessageBox() As DialogResult
         Try
-            Dim objMsg As New MessageForm
-            Return objMsg.ShowDialog()
+            Using objMsg As New MessageForm
+                Return objMsg.ShowDialog()
+            End Using
         Catch ex As Exception
             GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ' A failure to show the dialog counts as Cancel, so the caller takes no action.
@@ -312,8 +313,9 @@ Partial Public Module MainModule
     End Function
     Public Function ShowDuplicateMsgform(ByVal msgid As String, ByVal subject As String) As DialogResult
         Try
-            Dim objMsg As New frmDuplicateMsg(msgid, subject)
-            Return objMsg.ShowDialog()
+            Using objMsg As New frmDuplicateMsg(msgid, subject)
+                Return objMsg.ShowDialog()
+            End Using
         Catch ex As Exception
             GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ' As with the save prompt, an error here is treated as Cancel.
