@@ -321,6 +321,7 @@ Public Module MainModule
             ' WaitDialogFormClose(True); with text, it replaces the single WaitDlgForm, which is
             ' closed with WaitDialogFormClose(False).
             If strContain Is Nothing Then
+                ReDim Preserve WaitdlgObject(WiatdlgIdx)
                 WaitdlgObject(WiatdlgIdx) = New WaitDialogForm("", My.Resources.App_Processing, New Size(120 * ScaleFactor, 50 * ScaleFactor), parentForms)
                 WaitdlgObject(WiatdlgIdx).AutoScaleMode = AutoScaleMode.Dpi
                 WiatdlgIdx = WiatdlgIdx + 1
