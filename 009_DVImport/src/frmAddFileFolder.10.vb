@@ -105,7 +105,7 @@ Partial Public Class frmAddFileFolder
                                         RenameNode(Me.trvAdd.FocusedNode, oldn, newname)
 
                                         For K = 0 To dsTree.Tables("SOURCE").Rows.Count - 1
-                                            If dsTree.Tables("SOURCE").Rows(K)("DIR").ToString.StartsWith(oldpath) Then
+                                            If dsTree.Tables("SOURCE").Rows(K)("DIR").ToString = oldpath OrElse dsTree.Tables("SOURCE").Rows(K)("DIR").ToString.StartsWith(oldpath & "\") Then
                                                 dsTree.Tables("SOURCE").Rows(K).Item("DIR") = ReplaceFirstOccurrence(dsTree.Tables("SOURCE").Rows(K).Item("DIR"), oldpath, Me.trvAdd.FocusedNode.Item("DIR"))
                                             End If
                                         Next
@@ -200,7 +200,7 @@ Partial Public Class frmAddFileFolder
                                                 RenameNode(Me.trvAdd.Selection(i), oldn, newname)
 
                                                 For K = 0 To dsTree.Tables("SOURCE").Rows.Count - 1
-                                                    If dsTree.Tables("SOURCE").Rows(K)("DIR").ToString.StartsWith(oldpath) Then
+                                                    If dsTree.Tables("SOURCE").Rows(K)("DIR").ToString = oldpath OrElse dsTree.Tables("SOURCE").Rows(K)("DIR").ToString.StartsWith(oldpath & "\") Then
                                                         dsTree.Tables("SOURCE").Rows(K).Item("DIR") = ReplaceFirstOccurrence(dsTree.Tables("SOURCE").Rows(K).Item("DIR"), oldpath, Me.trvAdd.Selection(i).Item("DIR"))
                                                     End If
                                                 Next
@@ -210,6 +210,7 @@ Partial Public Class frmAddFileFolder
                                         ElseIf trvAdd.Selection(i).GetValue("FILEFOLDER") = "EF" Then
                                             Dim newpath As String
                                             Dim srcline As DataRow = dsTree.Tables("SOURCE").Rows.Find(trvAdd.Selection(i).GetValue("PATH"))
+                                            newname = PropProf.FileName
 
                                             srcline.Item("NAME") = newname
                                             newpath = ReplaceLastOccurrence(srcline.Item("DIR").ToString, oldn, newname)
