@@ -49,16 +49,17 @@ Partial Public Class frmAddFileFolder
                 Exit Sub
             End If
 
+            'implement extn of earlier name
+            Dim itemType As String = e.Node("FILEFOLDER").ToString()
+            If (itemType = "DF" OrElse itemType = "FF") AndAlso System.IO.Path.GetExtension(newval) <> System.IO.Path.GetExtension(oldVal) Then
+                e.Node("NAME") = newval + System.IO.Path.GetExtension(oldVal)
+                newval = e.Node("NAME")
+            End If
             ' Names are compared only among siblings, or among root nodes when there is no parent.
             If DuplicateName(e.Node.ParentNode, e.Node) = True Then
                 XtraMessageBox.Show(Message("Imp1"), strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 e.Node("NAME") = oldVal
                 Exit Sub
-            End If
-            'implement extn of earlier name
-            If System.IO.Path.GetExtension(newval) <> System.IO.Path.GetExtension(oldVal) Then
-                e.Node("NAME") = newval + System.IO.Path.GetExtension(oldVal)
-                newval = e.Node("NAME")
             End If
 
             ''Rename File and Folders
@@ -81,7 +82,7 @@ Partial Public Class frmAddFileFolder
                                 ' The old folder path is also the prefix of every row beneath it,
                                 ' so rows under the folder get that prefix swapped for the
                                 ' folder's new DIR.
-                                If dsTree.Tables("SOURCE").Rows(i).Item("DIR").ToString.StartsWith(Path) Then
+                                If dsTree.Tables("SOURCE").Rows(i).Item("DIR").ToString = Path OrElse dsTree.Tables("SOURCE").Rows(i).Item("DIR").ToString.StartsWith(Path & "\") Then
                                     dsTree.Tables("SOURCE").Rows(i).Item("DIR") = ReplaceFirstOccurrence(dsTree.Tables("SOURCE").Rows(i).Item("DIR"), Path, e.Node("DIR"))
                                 End If
                             Next
@@ -215,7 +216,8 @@ Partial Public Class frmAddFileFolder
         Try
             For i As Integer = 0 To trvAdd.Selection.Count - 1
                 ' The prefix pattern selects the chosen item together with all rows beneath it.
-                Dim dr1() As DataRow = dsTree.Tables("SOURCE").Select("PATH LIKE '" & Replace((trvAdd.Selection(i).GetValue("PATH").ToString & "%"), "'", "''") & "'")
+                Dim selPath As String = trvAdd.Selection(i).GetValue("PATH").ToString
+                Dim dr1() As DataRow = dsTree.Tables("SOURCE").Select("PATH = '" & Replace(selPath, "'", "''") & "' OR PATH LIKE '" & Replace((insertEscChar(selPath) & IO.Path.DirectorySeparatorChar & "%"), "'", "''") & "'")
                 Dim blnProfValUpdate As Boolean = False
                 PropProf.setFiledetailsprofiledata_forimportonly(dr1, String.Empty, String.Empty, String.Empty, txtDesc.Text.Trim, String.Empty, ProfileProperty.ProfileProperty.OCRProf.Preserve, txtNotes.Text.Trim, cmbIcon.Value, lkupWF.EditValue, "SUBFOLDER", trvAdd.FocusedNode.Item("PATH").ToString, True, blnProfValUpdate)
 
@@ -367,9 +369,9 @@ Partial Public Class frmAddFileFolder
                 lststrPaths.Insert(i, trvAdd.Selection(i).GetValue("PATH").ToString)
             Next
             For i As Integer = 0 To lststrPaths.Count - 1
-                ' The trailing % matches the item and everything below it. Quotes are doubled so a
-                ' path with ' stays inside the filter literal.
-                dr = dsTree.Tables("SOURCE").Select("PATH LIKE '" & Replace((insertEscChar(lststrPaths(i).ToString) & "%"), "'", "''") & "'")
+                ' The item itself, and with the separator and trailing % everything below it. Quotes
+                ' are doubled so a path with ' stays inside the filter literal.
+                dr = dsTree.Tables("SOURCE").Select("PATH = '" & Replace(lststrPaths(i).ToString, "'", "''") & "' OR PATH LIKE '" & Replace((insertEscChar(lststrPaths(i).ToString) & IO.Path.DirectorySeparatorChar & "%"), "'", "''") & "'")
 
                 If dr.Count > 0 Then
                     For Each dro As DataRow In dr
