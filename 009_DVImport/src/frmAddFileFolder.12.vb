@@ -125,6 +125,7 @@ Partial Public Class frmAddFileFolder
                 strParentID = strParentID.Substring(1)
             End If
             Call LocationSelected(strParentID, ov.arrNamePath(0).ToString.Substring(ov.arrNamePath(0).ToString.IndexOf("\") + 1))
+            ov.Dispose()
         Catch ex As Exception
             WriteLog(ex.ToString())
             If show_error Then
@@ -134,8 +135,8 @@ Partial Public Class frmAddFileFolder
     End Sub
 
     ''' <summary>
-    ''' Errors in this method are caught and dropped without a log or message, so a failed step
-    ''' leaves the form partly updated.
+    ''' Errors in this method are caught and logged, so a failed step leaves the form partly
+    ''' updated.
     ''' </summary>
     Private Sub LocationSelected(strParentID As String, strParentPath As String)
         Try
@@ -297,6 +298,10 @@ Partial Public Class frmAddFileFolder
                 XtraMessageBox.Show(Message("A49"), strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End If
         Catch ex As Exception
+            WriteLog(ex.ToString())
+            If show_error Then
+                MsgBox(ex.ToString)
+            End If
         End Try
     End Sub
 
