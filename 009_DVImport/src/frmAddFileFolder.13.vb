@@ -73,12 +73,12 @@ Partial Public Class frmAddFileFolder
 
                                     RenameNode(trvAdd.FocusedNode, oldFileName, strval)
                                     For i As Integer = 0 To dsTree.Tables("SOURCE").Rows.Count - 1
-                                        ' StartsWith is a plain prefix test. Every row whose DIR
-                                        ' begins with oldDir, including the focused row itself,
+                                        ' Every row whose DIR equals oldDir, or begins with oldDir
+                                        ' followed by a separator, including the focused row itself,
                                         ' gets that prefix swapped for the new DIR. For example,
                                         ' "C:\Old\a.txt" becomes "C:\New\a.txt" when oldDir is
                                         ' "C:\Old" and the new DIR is "C:\New".
-                                        If dsTree.Tables("SOURCE").Rows(i)("DIR").ToString.StartsWith(oldDir) Then
+                                        If dsTree.Tables("SOURCE").Rows(i)("DIR").ToString = oldDir OrElse dsTree.Tables("SOURCE").Rows(i)("DIR").ToString.StartsWith(oldDir & "\") Then
                                             dsTree.Tables("SOURCE").Rows(i)("DIR") = ReplaceFirstOccurrence(dsTree.Tables("SOURCE").Rows(i)("DIR"), oldDir, trvAdd.FocusedNode("DIR"))
                                         End If
                                     Next
