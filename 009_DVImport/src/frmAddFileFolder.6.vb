@@ -89,6 +89,8 @@ Partial Public Class frmAddFileFolder
                     frm.ShowDialog()
                     ' DV-9830: Unable to import batch process files and profile folder kept disappeared
                     cmdImport.Enabled = False
+                    btnAdd.Enabled = True
+                    cmdCancel.Enabled = True
                     WaitDialogFormClose(False)
                     DefaultCursorSB()
                     Exit Sub
@@ -316,7 +318,7 @@ Partial Public Class frmAddFileFolder
                         ' A relation is saved only when both the message and at least one
                         ' attachment were found. All attachment IDs are passed as one
                         ' comma-separated value.
-                        If StrSelectedRelationMSGID <> "" And strSelectedRelationAttachIDs <> "" Then
+                        If StrSelectedRelationMSGID <> "" And StrSelectedRelationMSGID <> "-1" And strSelectedRelationAttachIDs <> "" Then
                             Dim parameter As New ArrayList()
                             Dim Paramvalues As New ArrayList()
                             Dim ParamType As New ArrayList()
@@ -347,12 +349,18 @@ Partial Public Class frmAddFileFolder
             Close()
             System.Windows.Forms.Application.DoEvents()
         Catch ex As Exception
-            ' Errors are logged and shown only when show_error is set. Close is never reached on
-            ' this path, so the dialog stays open.
+            ' Errors are logged, and the full detail is shown only when show_error is set. Close
+            ' is never reached on this path, so the dialog stays open.
             WaitDialogFormClose(False)
+            DefaultCursorSB()
+            cmdImport.Enabled = True
+            btnAdd.Enabled = True
+            cmdCancel.Enabled = True
             WriteLog(ex.ToString())
             If show_error Then
                 MsgBox(ex.ToString)
+            Else
+                XtraMessageBox.Show(ex.Message, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
 
 
