@@ -95,7 +95,7 @@ Partial Public Class frmAddFileFolder
 
     ''' <summary>
     ''' Returns True when a required property is DBNull or blank after trimming. REQUIREDFIELD is
-    ''' compared with the string "True". An exception also falls through to the default False.
+    ''' compared with the string "True". An exception also returns True.
     ''' </summary>
     Private Function RequiredFldCheck() As Boolean
         Try
@@ -111,6 +111,7 @@ Partial Public Class frmAddFileFolder
             If GalbeRio.ModMain.show_error Then
                 MsgBox(ex.ToString)
             End If
+            Return True
         End Try
     End Function
 
