@@ -24,6 +24,8 @@ Partial Public Class frmAddFileFolder
     ''' first and its result becomes the destination.
     ''' </summary>
     Private Sub FillContainer()
+        ' True while a CREATEFOLDERPATH call and the read of its result run.
+        Dim blnCreatingFolder As Boolean = False
         Try
             Dim drCont As DataRow
             Dim drStr As DataRow
@@ -160,12 +162,14 @@ Partial Public Class frmAddFileFolder
                                 ' This is one database call for each item that still has a
                                 ' DYNPATH. An exception here is not caught locally and ends the
                                 ' whole loop through the outer Catch.
+                                blnCreatingFolder = True
                                 objDB.storeProcedureNonQuery("CREATEFOLDERPATH", arrCrtFoldColNames, arrCrtFoldColVals, arrCrtFoldColSizes, arrCrtRetvals, arrCrtFoldColTypes, arrCrtFoldCoTypeSizes)
 
                                 ' If the call returns no values, indexing the empty ArrayList
                                 ' throws, and the outer Catch ends the loop with this row not
                                 ' added.
                                 Dim strParentFPIDPath As String = arrCrtRetvals(0).ToString
+                                blnCreatingFolder = False
                                 drCont.Item("DESTINATIONFILEPATH") = strParentFPIDPath
                                 ' These rows are selected by PATH, not SOURCEPATHFF. Clearing
                                 ' DYNPATH and storing the created id path in FOLDERPATH stops a
@@ -288,8 +292,10 @@ Partial Public Class frmAddFileFolder
                                 arrFoldCoTypeSizes.Add(6)
                                 ' This is a separate call from the file-row one. It only happens
                                 ' when DYNPATH is still non-empty after the file-row block.
+                                blnCreatingFolder = True
                                 objDB.storeProcedureNonQuery("CREATEFOLDERPATH", arrFoldColNames, arrFoldColVals, arrFoldColSizes, arrFoldRetvals, arrFoldColTypes, arrFoldCoTypeSizes)
                                 Dim strFoldParentFPIDPath As String = arrFoldRetvals(0).ToString
+                                blnCreatingFolder = False
                                 drStr.Item("DESTINATIONFOLDERPATH") = strFoldParentFPIDPath
                                 Dim drCopyFFs = (From n In PropProf.dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where n.Item("DOCID") = drItem.Item("PATH") Select n)
                                 If drCopyFFs.Count > 0 Then
@@ -460,8 +466,10 @@ Partial Public Class frmAddFileFolder
                                 arrCrtFoldColSizes.Add(1)
                                 arrCrtFoldColTypes.Add(SqlDbType.VarChar)
                                 arrCrtFoldCoTypeSizes.Add(6)
+                                blnCreatingFolder = True
                                 objDB.storeProcedureNonQuery("CREATEFOLDERPATH", arrCrtFoldColNames, arrCrtFoldColVals, arrCrtFoldColSizes, arrCrtRetvals, arrCrtFoldColTypes, arrCrtFoldCoTypeSizes)
                                 Dim strParentFPIDPath As String = arrCrtRetvals(0).ToString
+                                blnCreatingFolder = False
                                 ' The created id path replaces both the default destination and
                                 ' any FOLDERPATH-based one for this row.
                                 drCont.Item("DESTINATIONFILEPATH") = strParentFPIDPath
@@ -622,10 +630,12 @@ Partial Public Class frmAddFileFolder
                                 arrFoldColSizes.Add(1)
                                 arrFoldColTypes.Add(SqlDbType.VarChar)
                                 arrFoldCoTypeSizes.Add(6)
+                                blnCreatingFolder = True
                                 objDB.storeProcedureNonQuery("CREATEFOLDERPATH", arrFoldColNames, arrFoldColVals, arrFoldColSizes, arrFoldRetvals, arrFoldColTypes, arrFoldCoTypeSizes)
                                 ' An empty return list makes this index throw, and the outer Catch
                                 ' then ends the loop before this folder row is added.
                                 Dim strFoldParentFPIDPath As String = arrFoldRetvals(0).ToString
+                                blnCreatingFolder = False
                                 drStr.Item("DESTINATIONFOLDERPATH") = strFoldParentFPIDPath
                                 Dim drCopyFFs = (From n In PropProf.dsFl_Prof.Tables("FILEDETAILS").AsEnumerable Where n.Item("DOCID") = drItem.Item("PATH") Select n)
                                 If drCopyFFs.Count > 0 Then
@@ -686,6 +696,8 @@ Partial Public Class frmAddFileFolder
             ' not reversed here.
             WriteLog(ex.ToString)
             If show_error = True Then MsgBox(ex.ToString)
+            ' A failed folder creation stops the import, so no partial list is imported.
+            If blnCreatingFolder Then Throw
         End Try
     End Sub
 
