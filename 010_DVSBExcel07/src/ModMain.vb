@@ -230,13 +230,15 @@ Module ModMain
 	Public Sub CreateConnection()
 		Try
 
-			currentUserID = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False).GetValue("SYSLG")
-			sqlInstanceName = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False).GetValue("SQLINSTANCENAME")
+			Using dvsbKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False)
+				currentUserID = dvsbKey.GetValue("SYSLG")
+				sqlInstanceName = dvsbKey.GetValue("SQLINSTANCENAME")
 
-			DBName = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB").GetValue("DBNAME")
+				DBName = dvsbKey.GetValue("DBNAME")
 
-			'Decrypt DB password retrieved from registry
-			SApwd = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB").GetValue("DBPWD")
+				'Decrypt DB password retrieved from registry
+				SApwd = dvsbKey.GetValue("DBPWD")
+			End Using
 			SApwd = GalbeRio.ModMain.DecryptString(SApwd, "", False)
 
 
