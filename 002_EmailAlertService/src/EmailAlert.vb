@@ -55,12 +55,12 @@ Public Class EmailAlert
                         columnDATA.Add(dtrecord.Rows(i)("FREQUENCYTIME").ToString)
                         columnName.Add("USEREMAIL")
                         columnDATA.Add(dtrecord.Rows(i)("USEREMAIL").ToString)
-                        ' This runs before the events are read. The empty Catch lets the row
-                        ' continue if the update fails, without logging anything.
+                        ' This runs before the events are read. The Catch logs a failed update
+                        ' and lets the row continue.
                         objDBAlert.storeProcedureNonQuery("UPDATEEMAILALERTSETTING", columnName, columnDATA)
 
                     Catch ex As Exception
-
+                        ModMain.WriteLogServer(ex.ToString)
                     End Try
 
                     columnName.Clear()
@@ -647,6 +647,7 @@ Public Class EmailAlert
                     ' Success resets the latch so a later outage is reported again.
                     blnDBservice = False
                 Catch ex As Exception
+                    sqlcon.Close()
                     ModMain.WriteLogServer(ex.ToString)
                     If Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("SendServiceAlert").ToString.ToUpper(Cl) = "TRUE" Then
                         ' blnDBservice, blnOCRservice and blnFileServerService latch after one
@@ -888,7 +889,7 @@ Public Class EmailAlert
                     columnDATA.Add(strFileID)
                     Param.Add(1)
                     DTYPE.Add(SqlDbType.VarChar)
-                    DSIZE.Add(10)
+                    DSIZE.Add(strFileID.Length)
 
                     columnName.Add("FILEOFFSET")
                     columnDATA.Add(Offset)
@@ -925,7 +926,7 @@ Public Class EmailAlert
                     columnDATA.Add(strFileID)
                     Param.Add(1)
                     DTYPE.Add(SqlDbType.VarChar)
-                    DSIZE.Add(10)
+                    DSIZE.Add(strFileID.Length)
 
                     columnName.Add("FILEOFFSET")
                     columnDATA.Add(Offset)
@@ -1019,11 +1020,13 @@ Public Class EmailAlert
     Private disposedValue As Boolean ' To detect redundant calls
     ' IDisposable
     Protected Overridable Sub Dispose(ByVal disposing As Boolean)
-        ' Releases objDBAlert on the first call only; later calls do nothing.
+        ' Releases objDBAlert and the service controllers on the first call only; later calls do nothing.
         If Not Me.disposedValue Then
             If disposing Then
                 objDBAlert.Dispose()
                 objDBAlert = Nothing
+                If docsOCR IsNot Nothing Then docsOCR.Dispose()
+                If docsFileServer IsNot Nothing Then docsFileServer.Dispose()
             End If
         End If
 
