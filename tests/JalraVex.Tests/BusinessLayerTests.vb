@@ -59,6 +59,16 @@ Public Class BusinessLayerTests
     End Sub
 
     <Fact>
+    Public Sub SignRequestPasswordChangeWithExpiryTodayKeepsOtherRequests()
+        ' An expiry that is not later than today leaves the date alone; the password still changes on this request only.
+        SqlServerFixture.Scalar("INSERT INTO SIGNREQUEST_MASTER (TOKENID,USERID,PASSWORD,CREATED_DATE) VALUES ('TOKPASS1','UR0001','one',GETDATE()),('TOKPASS2','UR0001','two',GETDATE())")
+        Dim m As New SignRequestMaster With {.TokenID = "TOKPASS1", .ReqPswd = True, .Password = "changed", .Expiry = True, .ExpiryDate = Now.Date}
+        Assert.True(m.UpdatePass_Expiry("TOKPASS1"))
+        Assert.Equal("two", SqlServerFixture.Scalar("SELECT PASSWORD FROM SIGNREQUEST_MASTER WHERE TOKENID='TOKPASS2'"))
+        Assert.NotEqual("one", SqlServerFixture.Scalar("SELECT PASSWORD FROM SIGNREQUEST_MASTER WHERE TOKENID='TOKPASS1'"))
+    End Sub
+
+    <Fact>
     Public Sub FlagAssignedAndCleared()
         Dim f As New Flag With {.FlagName = "Paid", .FlagImageID = 3}
         Dim result As Short
