@@ -149,6 +149,13 @@ Public Class BusinessLayerTests
     End Sub
 
     <Fact>
+    Public Sub SearchForAnyOfTwoWordsFindsTheEndingGivenSecond()
+        ' "*port.pdf" asks for names ending so, whether it comes first or after another word.
+        Dim s As New Search With {.SEARCHTEXT = "invoice *port.pdf", .CONDFLG = "0", .SFNAME = "Y", .SFOLDERFILE = 1, .UserID = "UR0001", .CalledFrom = Search.eCalledFrom.FromQuickSearch}
+        Assert.Equal("FL00000001>\Bills\report.pdf", s.SetSearchQueryFromDB().Tables(0).Rows(0)("IDNAMEPATH"))
+    End Sub
+
+    <Fact>
     Public Sub WorkflowWithStepAndTransitionRuns()
         Dim wf As New Workflow With {.WFName = "Approval", .IsValid = True}
         Dim st As New WFSteps With {.STEPNAME = "Review", .ORDERNO = 1, .PARTICIPANTS = "UR0001"}
