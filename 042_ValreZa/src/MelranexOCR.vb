@@ -70,7 +70,7 @@ Public Class MelranexOCR
     Dim sqlInstanceName As String
     Dim dbName As String
     <Runtime.InteropServices.DllImport("kernel32.dll", SetLastError:=True)> _
-    Private Shared Function SetProcessWorkingSetSize(procHandle As IntPtr, min As Int32, max As Int32) As Boolean
+    Private Shared Function SetProcessWorkingSetSize(procHandle As IntPtr, min As IntPtr, max As IntPtr) As Boolean
     End Function
     ''' <summary>
     ''' These values are stored in CONTAINER.OCR_FLAG, and StartInexing also writes several of them
@@ -2224,7 +2224,7 @@ Protected Overrides Sub OnStart(ByVal args() As String)
     ''' </summary>
     Public Sub OptimizeMemory()
         Try
-            SetProcessWorkingSetSize(System.Diagnostics.Process.GetCurrentProcess.Handle, -1, -1)
+            SetProcessWorkingSetSize(System.Diagnostics.Process.GetCurrentProcess.Handle, New IntPtr(-1), New IntPtr(-1))
         Catch ex As Exception
         End Try
     End Sub
