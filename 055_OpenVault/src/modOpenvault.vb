@@ -9,7 +9,7 @@ Imports System.Globalization
 Module modOpenvault
 
     <DllImport("kernel32.dll", CharSet:=CharSet.Auto, SetLastError:=True)>
-    Private Function SetProcessWorkingSetSize(ByVal procHandle As IntPtr, ByVal min As Integer, ByVal max As Integer) As Boolean
+    Private Function SetProcessWorkingSetSize(ByVal procHandle As IntPtr, ByVal min As IntPtr, ByVal max As IntPtr) As Boolean
     End Function
 
     Public arrParam As System.Collections.ArrayList
@@ -107,7 +107,7 @@ Module modOpenvault
     Public Sub OptimizeMemory()
         Try
             ' Passing -1 for both sizes asks Windows to trim this process's working set.
-            SetProcessWorkingSetSize(Process.GetCurrentProcess().Handle, -1, -1)
+            SetProcessWorkingSetSize(Process.GetCurrentProcess().Handle, New IntPtr(-1), New IntPtr(-1))
         Catch ex As Exception
             WriteLog(ex.ToString)
             If (show_error = True) Then
