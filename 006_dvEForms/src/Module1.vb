@@ -26,12 +26,12 @@ Module Module1
         Catch ex As Exception
         End Try
     End Sub
-    Private Declare Auto Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal procHandle As IntPtr, ByVal min As Integer, ByVal max As Integer) As Boolean
+    Private Declare Auto Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal procHandle As IntPtr, ByVal min As IntPtr, ByVal max As IntPtr) As Boolean
     Public Sub OptimizeMemory()
         Try
             ' Passing -1 for both sizes asks Windows to trim the working set. This runs on every
             ' LoadApplicationIcon call.
-            SetProcessWorkingSetSize(System.Diagnostics.Process.GetCurrentProcess.Handle, -1, -1)
+            SetProcessWorkingSetSize(System.Diagnostics.Process.GetCurrentProcess.Handle, New IntPtr(-1), New IntPtr(-1))
         Catch ex As Exception
             WriteLogServer(ex.ToString())
             If show_error Then
