@@ -673,7 +673,7 @@ Module mainModule
 
     Dim nIndex As Integer = 0
 
-    Private Declare Auto Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal procHandle As IntPtr, ByVal min As Integer, ByVal max As Integer) As Boolean
+    Private Declare Auto Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal procHandle As IntPtr, ByVal min As IntPtr, ByVal max As IntPtr) As Boolean
 
     ''' <summary>
     ''' A fixed en-US culture for case conversion, so name comparisons do not change with the user's
@@ -793,7 +793,7 @@ Module mainModule
             Dim myProcess As System.Diagnostics.Process
             myProcess = System.Diagnostics.Process.GetCurrentProcess()
             ' Passing -1 for both sizes asks Windows to trim the process working set.
-            SetProcessWorkingSetSize(myProcess.Handle, -1, -1)
+            SetProcessWorkingSetSize(myProcess.Handle, New IntPtr(-1), New IntPtr(-1))
 
         Catch ex As Exception
 
