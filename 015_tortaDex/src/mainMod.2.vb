@@ -394,7 +394,7 @@ Partial Module mainMod
         Try
             ' Passing -1 for both sizes asks Windows to trim the working set. Pages are moved out,
             ' not freed, and later access pages them back in.
-            SetProcessWorkingSetSize(System.Diagnostics.Process.GetCurrentProcess.Handle, -1, -1)
+            SetProcessWorkingSetSize(System.Diagnostics.Process.GetCurrentProcess.Handle, New IntPtr(-1), New IntPtr(-1))
         Catch ex As Exception
             WriteLogServer(ex.ToString)
             If show_error = True Then

@@ -18,7 +18,7 @@ Partial Module mainMod
     Friend dir As String
     Private ReadOnly UpdateLog As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\Melranex\Update_Log.log"
 
-    Private Declare Auto Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal procHandle As IntPtr, ByVal min As Int32, ByVal max As Int32) As Boolean
+    Private Declare Auto Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal procHandle As IntPtr, ByVal min As IntPtr, ByVal max As IntPtr) As Boolean
 
     ''' <summary>
     ''' Brings the database named in the Server key from the release SETTING.DBVERSION holds to the last of the
