@@ -700,14 +700,14 @@ Public Class frmWFAuditLog
 
 #Region "Memory Optimization"
     <System.Runtime.InteropServices.DllImport("kernel32.dll", CharSet:=System.Runtime.InteropServices.CharSet.Auto, SetLastError:=True)> _
-    Private Shared Function SetProcessWorkingSetSize(ByVal procHandle As IntPtr, ByVal min As Int32, ByVal max As Int32) As Boolean
+    Private Shared Function SetProcessWorkingSetSize(ByVal procHandle As IntPtr, ByVal min As IntPtr, ByVal max As IntPtr) As Boolean
     End Function
 
     Public Sub OptimizeMemory()
         Try
             ' Passing -1 for both sizes asks Windows to trim as many pages as it can from the
             ' process working set.
-            SetProcessWorkingSetSize(System.Diagnostics.Process.GetCurrentProcess().Handle, -1, -1)
+            SetProcessWorkingSetSize(System.Diagnostics.Process.GetCurrentProcess().Handle, New IntPtr(-1), New IntPtr(-1))
         Catch ex As Exception
 
             If ControlUseAtMain = UseAt.client Then
