@@ -557,12 +557,12 @@ Partial Module MainModule
         Catch ex As Exception
         End Try
     End Sub
-    Private Declare Auto Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal procHandle As IntPtr, ByVal min As Int32, ByVal max As Int32) As Boolean
+    Private Declare Auto Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal procHandle As IntPtr, ByVal min As IntPtr, ByVal max As IntPtr) As Boolean
     Public Sub OptimizeMemory()
         Try
             ' Passing -1 for both sizes asks Windows to trim this process's working set. Pages are
             ' moved out of physical memory, not freed, and may be faulted back in.
-            SetProcessWorkingSetSize(System.Diagnostics.Process.GetCurrentProcess.Handle, -1, -1)
+            SetProcessWorkingSetSize(System.Diagnostics.Process.GetCurrentProcess.Handle, New IntPtr(-1), New IntPtr(-1))
         Catch ex As Exception
             WriteLogServer(ex.ToString)
             If show_error Then MessageBox.Show(ex.ToString)
