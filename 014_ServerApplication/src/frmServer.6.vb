@@ -11,7 +11,7 @@ Partial Public Class frmServer
     Public docsSQL As ServiceProcess.ServiceController
     Public docsOCRSB As ServiceProcess.ServiceController
     Private Declare Auto Function SetProcessWorkingSetSize Lib "kernel32.dll" (
-    ByVal procHandle As IntPtr, ByVal min As Int32, ByVal max As Int32) As Boolean
+    ByVal procHandle As IntPtr, ByVal min As IntPtr, ByVal max As IntPtr) As Boolean
 
     ''' <summary>
     ''' Asks Windows to page out as much of this process's working set as it can. Pages come back on
@@ -21,7 +21,7 @@ Partial Public Class frmServer
         Try
             ' Passing -1 for both min and max is the Win32 request to trim the working set rather
             ' than to set new limits.
-            SetProcessWorkingSetSize(System.Diagnostics.Process.GetCurrentProcess.Handle, -1, -1)
+            SetProcessWorkingSetSize(System.Diagnostics.Process.GetCurrentProcess.Handle, New IntPtr(-1), New IntPtr(-1))
         Catch ex As Exception
             WriteLogServer(ex.ToString)
             If Show_Error = True Then
