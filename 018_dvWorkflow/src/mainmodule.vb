@@ -95,7 +95,7 @@ Public Module mainmodule
             ' Passing -1 for both limits asks Windows to trim as many pages as possible from this
             ' process's working set. Pages come back on demand, so the cost shows up later as page
             ' faults.
-            SetProcessWorkingSetSize(pHandle, -1, -1)
+            SetProcessWorkingSetSize(pHandle, New IntPtr(-1), New IntPtr(-1))
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
                 WriteLogError(ModMain.LogLocation.Client, ex)
@@ -172,7 +172,7 @@ Public Module mainmodule
         Return Guid.NewGuid().ToString()
     End Function
     <Runtime.InteropServices.DllImport("kernel32.dll", EntryPoint:="SetProcessWorkingSetSize", CharSet:=Runtime.InteropServices.CharSet.Auto, SetLastError:=True)> _
-    Private Function SetProcessWorkingSetSize(ByVal procHandle As IntPtr, ByVal min As Integer, ByVal max As Integer) As Boolean
+    Private Function SetProcessWorkingSetSize(ByVal procHandle As IntPtr, ByVal min As IntPtr, ByVal max As IntPtr) As Boolean
     End Function
 
 End Module
