@@ -71,7 +71,7 @@ Partial Public Class DVViewer
     ''' </summary>
     Private Sub OptimizeMemory()
         Try
-            SetProcessWorkingSetSize(System.Diagnostics.Process.GetCurrentProcess().Handle, -1, -1)
+            SetProcessWorkingSetSize(System.Diagnostics.Process.GetCurrentProcess().Handle, New IntPtr(-1), New IntPtr(-1))
         Catch ex As Exception
             MsgBox(ex.ToString)
         End Try
