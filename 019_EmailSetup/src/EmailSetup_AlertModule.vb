@@ -41,7 +41,7 @@ Public Module EmailSetup_AlertModule
         Server = 1
         dvServerModule = Server
     End Enum
-    Private Declare Auto Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal procHandle As IntPtr, ByVal min As Integer, ByVal max As Integer) As Boolean
+    Private Declare Auto Function SetProcessWorkingSetSize Lib "kernel32.dll" (ByVal procHandle As IntPtr, ByVal min As IntPtr, ByVal max As IntPtr) As Boolean
     Public newImage As Icon
     Public filltxtSMTPName As Boolean = False
     Public dbPwd As String
@@ -164,7 +164,7 @@ Public Module EmailSetup_AlertModule
         Try
             ' Passing -1 as both minimum and maximum asks Windows to trim as many pages as
             ' possible from the current process working set.
-            SetProcessWorkingSetSize(Diagnostics.Process.GetCurrentProcess.Handle, -1, -1)
+            SetProcessWorkingSetSize(Diagnostics.Process.GetCurrentProcess.Handle, New IntPtr(-1), New IntPtr(-1))
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
