@@ -406,8 +406,7 @@ Module main_module
                         arrColValues.Add(strFileID)
                         arrColRevVers.Add(1)
                         arrSize.Add(SqlDbType.VarChar)
-                        ' Unlike the single-read branch, the FID size here is fixed at 10.
-                        arrDbtypeOutput.Add(10)
+                        arrDbtypeOutput.Add(strFileID.Length)
                         arrCols.Add("FILEOFFSET")
                         arrColValues.Add(i)
                         arrColRevVers.Add(1)
@@ -441,7 +440,7 @@ Module main_module
                         arrColValues.Add(strFileID)
                         arrColRevVers.Add(1)
                         arrSize.Add(SqlDbType.VarChar)
-                        arrDbtypeOutput.Add(10)
+                        arrDbtypeOutput.Add(strFileID.Length)
                         arrCols.Add("FILEOFFSET")
                         arrColValues.Add(i)
                         arrColRevVers.Add(1)
