@@ -134,6 +134,27 @@ Public Class FilenameTemplateTests
         Assert.Equal(0, Count("Note <<YYYYMMDD>>"))
     End Sub
 
+    ' Add, then Cancel, then Edit: the entry shows the focused template again, not the emptied Add entry.
+    <Fact>
+    Public Sub EditAfterACancelledAddShowsTheFocusedTemplate()
+        Add("UR0001", "Memo <<DD>>")
+        Dim row As DataRow = Nothing, name As String = Nothing, profile As Object = Nothing
+        Dialog("UR0001", Sub(f)
+                             Pick(f, "Memo <<DD>>")
+                             Click(f, "btnAdd")
+                             Click(f, "btnCancel")
+                             Dim v = CType(Boxes.Find(Of GridControl)(f, "gdFileTemplate").MainView, GridView)
+                             row = v.GetDataRow(v.FocusedRowHandle)
+                             Click(f, "btnEdit")
+                             name = Boxes.Find(Of TextEdit)(f, "txtFileName").Text
+                             profile = Boxes.Find(Of LookUpEdit)(f, "lkpProfile").EditValue
+                             Click(f, "btnCancel")
+                         End Sub)
+        Assert.Equal("Memo <<DD>>", row("FILENAME").ToString)
+        Assert.Equal("Memo <<DD>>", name)
+        Assert.Equal("PF0002", CStr(profile))
+    End Sub
+
     <Fact>
     Public Sub ASecondTemplateOfTheSameValueForTheProfileIsRefused()
         Add("UR0001", "Report <<MMM>>")
