@@ -106,6 +106,25 @@ Public Class dvEFormsTests
         ctl.FindForm().Close()
     End Sub
 
+    ' A form whose stored template is null (no Word or Excel document) opens for editing with its fields.
+    <Fact>
+    Public Sub EditsAFormWithoutATemplate()
+        Dim ctl As Designer = Open(Designer.FormOpenMode.NewForm)
+        ctl.Controls.Find("txtFname", True)(0).Text = "Expense claim"
+        Dim label As NavBarItem = CType(GetType(Designer).GetProperty("nbiLabel", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(ctl), NavBarItem)
+        Using d As New Dialogs(New Dictionary(Of String, String()) From {
+                {"frmItems", {"txtFieldName", "Amount", "SimpleButton1"}}, {"frmVersion", {"txtVersionNo", "1", "btnOK"}}})
+            Handler(ctl, "GridControl2_DragDrop", New DragEventArgs(New DataObject(label), 0, 0, 0, DragDropEffects.Move, DragDropEffects.Move))
+            Handler(ctl, "btnFinalSave_Click", EventArgs.Empty)
+        End Using
+        ctl.FindForm().Close()
+        Dim id As String = CStr(SqlServerFixture.Scalar("SELECT FORMID FROM EFORM_MASTER WHERE FORMNAME = 'Expense claim'"))
+        SqlServerFixture.Scalar("UPDATE EFORM_MASTER SET DOCTEMPLATE = NULL WHERE FORMID = @p0", id)
+        Dim back As Designer = Open(Designer.FormOpenMode.EditForm, id)
+        Assert.Equal({"Amount"}, back.dtChild.Rows.Cast(Of DataRow).Select(Function(r) r("NAME").ToString).ToArray)
+        back.FindForm().Close()
+    End Sub
+
     <Fact>
     Public Sub RefusesAFieldNameTheFormAlreadyHas()
         Dim taken As New DataTable
