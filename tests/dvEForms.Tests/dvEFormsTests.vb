@@ -125,6 +125,18 @@ Public Class dvEFormsTests
         back.FindForm().Close()
     End Sub
 
+    ' Editing a combo box field and pressing OK keeps its values as they were stored.
+    <Fact>
+    Public Sub ResavingAComboBoxKeepsItsAmpersands()
+        Using f As New Global.dvEForms.frmItems("COMBOBOX", 1, "Label") With {
+                .caption = "Dept", .ControlProp = "R&&D,Sales", .defaultValue = "Sales", .selectedSizeIndex = "0", .dtForSameNameCheck = New DataTable}
+            f.Show()
+            CType(f.Controls.Find("SimpleButton1", True)(0), Button).PerformClick()
+            Assert.Equal(DialogResult.OK, f.DialogResult)
+            Assert.Equal("R&&D,Sales", f.ControlProp)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub RefusesAFieldNameTheFormAlreadyHas()
         Dim taken As New DataTable
