@@ -137,6 +137,18 @@ Public Class dvEFormsTests
         End Using
     End Sub
 
+    ' Editing an attachment field with a size limit and pressing OK keeps its operator.
+    <Fact>
+    Public Sub ResavingAnAttachmentKeepsItsSizeOperator()
+        Using f As New Global.dvEForms.frmAttachments("ATTACHMENT", 1, "Receipt") With {
+                .IsAttachment = True, .AttachOpp = "1", .AttachmentSize = "5", .dtForSameNameCheck = New DataTable}
+            f.Show()
+            CType(f.Controls.Find("SimpleButton1", True)(0), Button).PerformClick()
+            Assert.Equal(DialogResult.OK, f.DialogResult)
+            Assert.Equal("1", f.AttachOpp)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub RefusesAFieldNameTheFormAlreadyHas()
         Dim taken As New DataTable
