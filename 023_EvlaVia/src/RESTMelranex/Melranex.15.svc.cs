@@ -38,8 +38,8 @@ namespace RESTMelranex
             Upload objUpload = new Upload();
             try
             {
-                //generating timestamp concate with the file name...
-                string rnd = Convert.ToString(DateTime.Now.Millisecond) + Name;
+                //generating unique prefix concate with the file name...
+                string rnd = Guid.NewGuid().ToString("N") + Name;
 
                 //we are saving file in server to remove ambigiuity
                 string path = ResolveUploadPath(rnd);
@@ -99,7 +99,6 @@ namespace RESTMelranex
                         {
                             var pageCount = objgdpicimging.TiffGetPageCount(imgID);
                             bool flag = true;
-                            rnd = nameWithoutExtension + ".pdf";
 
                             for (int i = 1; i <= pageCount; i++)
                             {
@@ -115,6 +114,7 @@ namespace RESTMelranex
 
                             if (flag)
                             {
+                                rnd = nameWithoutExtension + ".pdf";
                                 objgdPDF.SaveToFile(System.Web.HttpContext.Current.Server.MapPath("~") + "Upload\\" + nameWithoutExtension + ".pdf");
                                 GdPicture10.GdPictureStatus status = objgdPDF.GetStat();
                             }
@@ -366,7 +366,7 @@ namespace RESTMelranex
                     else
                         arrValue.Add(LD.UserId);
 
-                    intCanCreateProfile = new DataView(DB.storeProcedureDataTable("API_POSTVALUES", arrParam, arrValue, null), "PROFILEID = '" + Profile + "'", "PROFILEID", DataViewRowState.CurrentRows).Table.Rows.Count;
+                    intCanCreateProfile = new DataView(DB.storeProcedureDataTable("API_POSTVALUES", arrParam, arrValue, null), "PROFILEID = '" + Profile + "'", "PROFILEID", DataViewRowState.CurrentRows).Count;
                 }
 
                 if (Profile == "-1" || intCanCreateProfile == 0)
@@ -637,7 +637,7 @@ namespace RESTMelranex
                                         {
                                             var result = (from _ds in ds.Tables[0].AsEnumerable()
                                                           join _ds1 in ds.Tables[1].AsEnumerable()
-                                                          on _ds.Field<int>("Index") equals _ds1.Field<int>("Index")
+                                                          on _ds.Field<string>("Index") equals _ds1.Field<string>("Index")
                                                           where _ds.Field<string>("Index") == dtProperty.Rows[j]["PROPERTYNAME"].ToString()
                                                           select new { IndexValue = _ds1.Field<string>("IndexValue") });
 
