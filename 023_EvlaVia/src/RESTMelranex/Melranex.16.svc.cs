@@ -87,6 +87,7 @@ namespace RESTMelranex
             string f = "";
             string notes = "";
             LoginDetails obj = new LoginDetails();
+            DBOperation.clsSQLDBOperation firstDB = null, storeDB = null;
             try
             {
                 DataTable tbl = new DataTable(), lo = new DataTable();
@@ -178,7 +179,7 @@ namespace RESTMelranex
                     return objreturn;
                 }
 
-                DB = new DBOperation.clsSQLDBOperation(connStr);
+                firstDB = DB = new DBOperation.clsSQLDBOperation(connStr);
 
                 DB.OpenConnection();
                 // ISDUPLICATEBYNAME is given the upper-cased name and returns "-1" when no file of
@@ -242,7 +243,7 @@ namespace RESTMelranex
                     arrValue.Add(Section);
                     arrDbType.Add(SqlDbType.NVarChar);
                     arrType.Add(ParameterDirection.Input);
-                    arrSize.Add(10);
+                    arrSize.Add(Section.Length);
 
                     arrParam.Add("FOLDERID");
                     arrValue.Add(ParentID);
@@ -536,11 +537,11 @@ namespace RESTMelranex
                     {
 
 
-                        // Ampersands are escaped before parsing so that a bare & in a value does
-                        // not make the XML invalid. This also escapes ones that are already
-                        // escaped, so "&amp;" arrives as the literal text "&amp;". A null
+                        // Bare ampersands are escaped before parsing so that a bare & in a value
+                        // does not make the XML invalid. Ampersands that already start an entity
+                        // are left as they are. A null
                         // IndexValues throws here and ends up in the catch below.
-                        XDocument doc = XDocument.Parse(IndexValues.Replace("&", "&amp;")); // To handle & 
+                        XDocument doc = XDocument.Parse(System.Text.RegularExpressions.Regex.Replace(IndexValues, "&(?!(amp|lt|gt|quot|apos|#[0-9]+|#x[0-9a-fA-F]+);)", "&amp;")); // To handle & 
 
                         DataSet ds = new DataSet();
                         ds.ReadXml(doc.CreateReader());
@@ -788,9 +789,9 @@ namespace RESTMelranex
                 arrType.Add(ParameterDirection.Input);
                 arrDbType.Add(SqlDbType.Binary);
                 arrSize.Add(8);
-                // A fresh connection is opened for NEWFILE; the one opened at line 218 is not
-                // closed here.
-                DB = new DBOperation.clsSQLDBOperation(connStr);
+                // A fresh connection is opened for NEWFILE; it and the first one are closed in
+                // the finally block.
+                storeDB = DB = new DBOperation.clsSQLDBOperation(connStr);
                 DB.OpenConnection();
 
                 DB.storeProcedureNonQuery("NEWFILE", arrParam, arrValue, arrType, ref arrReturn, arrDbType, arrSize);
@@ -849,14 +850,16 @@ namespace RESTMelranex
             {
                 arrResponse = new System.Collections.ArrayList();
                 arrResponse.Add("1");
-                // The full exception text, including the stack trace, is returned to the caller.
-                arrResponse.Add(common_exception_msg + Ex.ToString());
+                // The exception's message, without its stack trace, is returned to the caller.
+                arrResponse.Add(common_exception_msg + Ex.Message);
 
                 objreturn.Result = getAllResponse(arrResponse);
                 return objreturn;
             }
             finally
             {
+                if (firstDB != null) firstDB.closeConnection();
+                if (storeDB != null) storeDB.closeConnection();
                 // This runs on every exit, including early returns, so the response format always
                 // follows the Format query parameter.
                 ResponseFormat = System.ServiceModel.Web.WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
@@ -879,6 +882,7 @@ namespace RESTMelranex
         public DataTable ExecuteStoreProcedurePostMethod(System.Collections.ArrayList arrParameter, System.Collections.ArrayList arrayValue = null, System.Collections.ArrayList arrayType = null, System.Collections.ArrayList arrayDbType = null, System.Collections.ArrayList arraySize = null)
         {
             DataTable _dt = new DataTable();
+            DBOperation.clsSQLDBOperation postDB = null;
             try
             {
                 System.Collections.ArrayList spArray = new System.Collections.ArrayList();
@@ -975,7 +979,7 @@ namespace RESTMelranex
 
                 }
 
-                DB = new DBOperation.clsSQLDBOperation(connStr);
+                postDB = DB = new DBOperation.clsSQLDBOperation(connStr);
                 DB.OpenConnection();
                 // The RETURN slot is the only Output parameter, so spReturn[0] is taken to hold
                 // its value.
@@ -991,6 +995,7 @@ namespace RESTMelranex
             }
             catch (Exception Ex)
             {
+                if (postDB != null) postDB.closeConnection();
                 // Rethrowing with "throw Ex" resets the stack trace to this method.
                 throw Ex;
 
