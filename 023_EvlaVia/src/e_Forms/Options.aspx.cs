@@ -238,9 +238,12 @@ namespace e_Forms
                         // Category
                         if(GeneralTabCategory != ""){
                             ListItem li = OptionsGeneralTabContentCategoryID.Items.FindByText(GeneralTabCategory);
-                            li.Selected = true;
-                            selectedCategory = li.Text;
-                            selectedCategoryID = li.Value;
+                            if (li != null)
+                            {
+                                li.Selected = true;
+                                selectedCategory = li.Text;
+                                selectedCategoryID = li.Value;
+                            }
                         }
 
                         // Security Tab
@@ -528,7 +531,7 @@ namespace e_Forms
                         {
                             // Document Creation Tab
                             IsCreateDoc = Convert.ToBoolean(dsOpt.Tables[3].Rows[0]["ISCREATEDOC"].ToString() != "" ? dsOpt.Tables[3].Rows[0]["ISCREATEDOC"] : false);
-                            CustomPDF = Convert.ToInt16(dsOpt.Tables[3].Rows[0]["CUSTUMPDF"]);
+                            CustomPDF = Convert.ToInt16(dsOpt.Tables[3].Rows[0]["CUSTUMPDF"] != DBNull.Value ? dsOpt.Tables[3].Rows[0]["CUSTUMPDF"] : 0);
                             FileContent = Convert.ToString(dsOpt.Tables[3].Rows[0]["FILECONTENT"]);
                             if (FileContent.Length > 0)
                             {
@@ -1559,7 +1562,7 @@ namespace e_Forms
                     DynamicPath = documentCreation[2].ToString();
                     if (DynamicPath == "")
                     {
-                        DynamicPath = ViewState["FolderPath"].ToString();
+                        DynamicPath = Convert.ToString(ViewState["FolderPath"]);
                     }
                     else
                     {
@@ -1567,7 +1570,7 @@ namespace e_Forms
                     }
                     if (documentCreation[3] == "")
                     {
-                        SaveLocation = ViewState["fileIDPath"].ToString();
+                        SaveLocation = Convert.ToString(ViewState["fileIDPath"]);
                     }
                     else
                     {
