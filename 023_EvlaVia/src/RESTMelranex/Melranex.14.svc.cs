@@ -98,7 +98,7 @@ public partial class Melranex : IAuthentication, IUserDetail, IFileDetail, IProf
             arrResponse = new ArrayList();
 
             arrResponse.Add("1"); //(int)ResponseCode.InvalidSuccess
-            arrResponse.Add(common_exception_msg + ex.ToString());
+            arrResponse.Add(common_exception_msg + ex.Message);
 
             objUpload.Result = getAllResponse(arrResponse);
 
@@ -230,7 +230,7 @@ public partial class Melranex : IAuthentication, IUserDetail, IFileDetail, IProf
             arrResponse = new ArrayList();
 
             arrResponse.Add("1"); //(int)ResponseCode.InvalidSuccess
-            arrResponse.Add(common_exception_msg + ex.ToString());
+            arrResponse.Add(common_exception_msg + ex.Message);
 
             objUpload.Result = getAllResponse(arrResponse);
 
@@ -364,7 +364,7 @@ public partial class Melranex : IAuthentication, IUserDetail, IFileDetail, IProf
             arrResponse = new ArrayList();
 
             arrResponse.Add("1"); //(int)ResponseCode.InvalidSuccess
-            arrResponse.Add(common_exception_msg + ex.ToString());
+            arrResponse.Add(common_exception_msg + ex.Message);
 
             objUpload.Result = getAllResponse(arrResponse);
 
@@ -743,7 +743,7 @@ public partial class Melranex : IAuthentication, IUserDetail, IFileDetail, IProf
             arrResponse = new ArrayList();
 
             arrResponse.Add("1"); //(int)ResponseCode.InvalidSuccess
-            arrResponse.Add(common_exception_msg + ex.ToString());
+            arrResponse.Add(common_exception_msg + ex.Message);
 
             objUpload.Result = getAllResponse(arrResponse);
             if (this.DB != null)
