@@ -364,7 +364,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + e.ToString());
+                arrResponse.Add(common_exception_msg + e.Message);
                 objResultMessage.Result = getAllResponse(arrResponse);
                 return objResultMessage;
             }
@@ -448,7 +448,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + e.ToString());
+                arrResponse.Add(common_exception_msg + e.Message);
                 objResultMessage.Result = getAllResponse(arrResponse);
                 return objResultMessage;
             }
@@ -520,7 +520,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + exc.ToString());
+                arrResponse.Add(common_exception_msg + exc.Message);
                 objResultMessage.Result = getAllResponse(arrResponse);
                 return objResultMessage;
             }
@@ -565,7 +565,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + e.ToString());
+                arrResponse.Add(common_exception_msg + e.Message);
                 objResultMessage.Result = getAllResponse(arrResponse);
                 return objResultMessage;
             }
