@@ -688,11 +688,11 @@ namespace RESTMelranex
             }
             catch (System.Exception ex)
             {
-                // The full exception text, stack trace included, is appended to the failure
+                // The exception's message, without its stack trace, is appended to the failure
                 // message returned to the caller.
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objresultnewfolder.Result = getAllResponse(arrResponse);
                 return objresultnewfolder;
             }
