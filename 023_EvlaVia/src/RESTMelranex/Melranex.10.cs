@@ -343,7 +343,7 @@ namespace RESTMelranex
                 API_WFActionDetail objresult1 = new API_WFActionDetail();
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + e.ToString());
+                arrResponse.Add(common_exception_msg + e.Message);
                 objresult1.Result = getAllResponse(arrResponse);
                 return objresult1;
             }
@@ -421,7 +421,7 @@ namespace RESTMelranex
                 FileFolders objresult1 = new FileFolders();
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + e.ToString());
+                arrResponse.Add(common_exception_msg + e.Message);
                 objresult1.Result = getAllResponse(arrResponse);
                 return objresult1;
             }
