@@ -100,7 +100,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objWFList.Result = getAllResponse(arrResponse);
                 return objWFList;
             }
@@ -186,7 +186,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objWFList.Result = getAllResponse(arrResponse);
                 return objWFList;
             }
@@ -247,7 +247,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objDelegateUser.Result = getAllResponse(arrResponse);
                 return objDelegateUser;
             }
@@ -357,7 +357,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objWFList.Result = getAllResponse(arrResponse);
                 return objWFList;
             }
