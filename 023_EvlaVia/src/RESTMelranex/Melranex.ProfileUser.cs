@@ -43,7 +43,7 @@ namespace RESTMelranex
             }
             catch (Exception ex)
             {
-                return new List<Profile> { new Profile { Response = common_exception_msg + ex.ToString() } };
+                return new List<Profile> { new Profile { Response = common_exception_msg + ex.Message } };
             }
             finally
             {
