@@ -313,7 +313,7 @@ namespace RESTMelranex
                     arrValue.Add(objNewFile.Section);
                     arrDbType.Add(System.Data.SqlDbType.NVarChar);
                     arrType.Add(1);
-                    arrSize.Add(10);
+                    arrSize.Add(objNewFile.Section.Length);
 
                     arrParam.Add("FOLDERID");
                     arrValue.Add(objNewFile.ParentID);
