@@ -124,7 +124,7 @@ namespace RESTMelranex
                         arrValue.Add(objNewFolder.Section);
                         arrDbType.Add(System.Data.SqlDbType.NVarChar);
                         arrType.Add(1);
-                        arrSize.Add(10);
+                        arrSize.Add(objNewFolder.Section.Length);
                         arrParam.Add("FOLDERID");
                         arrValue.Add(objNewFolder.ParentID);
                         arrDbType.Add(System.Data.SqlDbType.Char);
