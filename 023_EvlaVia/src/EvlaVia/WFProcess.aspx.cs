@@ -1372,7 +1372,7 @@ namespace EvlaVia
                                 File.WriteAllBytes(strPath,pdfdoc.ApplyDigitalSignature());
 
                                 DataTable dtSize = objDB.cmdDataTable("SELECT FILESIZE,PAGECOUNT FROM CONTAINER WHERE FILEID='" + SqlText(strID) + "'");
-                                 objChkIn.CheckIn(strID, str, dtSize.Rows[0]["FILESIZE"].ToString(),
+                                 objChkIn.CheckIn(strID, str, new FileInfo(strPath).Length.ToString(),
                                     Convert.ToInt16(dtSize.Rows[0]["PAGECOUNT"]),
                                     Resources.Resource.AppVerDigiSignature, false, true, false,
                                     clsAppSetting.ApplicationSetting.UserID, "", "0", 0, "", false, false, "", false, str, ClsCheckInOut.VersionSaveAs.KeepOriginal);
