@@ -155,6 +155,17 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void BehindATokenTheApiImportsAFileIntoASectionOfALongName()
+        {
+            Sql("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, FOLDERDELETEFLAG) VALUES ('FD13480001', 'Letters1348', '0', GETDATE(), GETDATE(), 'UR0001', 'N')");
+            Sql("INSERT INTO SECTION (SECTIONID, SECTIONNAME, FOLDERID, SECTYPE) VALUES ('SC13480001', 'Correspondence1348', 'FD13480001', 0)");
+            string sent = http.PostAsync(site.Url + "MelranexAPI/NewFile?TokenID=" + Token() + "&Name=letter1348.txt&ParentID=FD13480001" +
+                "&DocNotes=&Desc=&Profile=&IndexValues=&Section=Correspondence1348&Duplicate=&FlagName=", Bytes("dear sir")).Result.Content.ReadAsStringAsync().Result;
+            Assert.Contains("<StatusCode>0</StatusCode>", sent);
+            Assert.Equal("SC13480001", site.Sql("SELECT SECTIONID FROM CONTAINER WHERE FILENAME = 'letter1348.txt'"));
+        }
+
+        [Fact]
         public void BehindATokenTheApiListsTheItemsRelatedToAFileAndToAFolder()
         {
             Sql("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERDESC, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, FOLDERDELETEFLAG) VALUES ('FD93000000', 'Projects', 'the projects', '0', GETDATE(), GETDATE(), 'UR0001', 'N')");
