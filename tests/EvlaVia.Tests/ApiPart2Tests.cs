@@ -128,6 +128,20 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void AWorkflowRunWhoseStepWasActedOnIsNotReportedCancelled()
+        {
+            Sql("INSERT INTO WFMASTER (WFID, WFNAME, WFDESC) VALUES ('WF13480001', 'Travel1348', 'Approves trips')");
+            Sql("INSERT INTO WFINSTANCEMASTER (INSTANCEID, WFID, WFNAME_LOG, DOCIDS, INITIATEDATE, INITIATEDBY_LOG, PROCESSID, CURRENTSTEP, CURRENTSTEPNAME) VALUES (1348, 'WF13480001', 'Travel1348', 'FL00000001', GETDATE(), 'ADMIN', 13481, 'ST13480001', 'Approve')");
+            Sql("INSERT INTO WFINSTANCEDETAILS (PROCESSID, INSTANCEID, STEPID, STEPNAME_LOG, ASSIGNEDDATE, PARTICIPANTLIST_LOG, NEXTPARTICIPANT) VALUES (13481, 1348, 'ST13480001', 'Approve', GETDATE(), 'UR0001', 'UR0001')");
+            Sql("INSERT INTO WFUSERACTIONS (USERACTIONID, PROCESSID, ACTIONBY_LOG, ACTIONDATE, TRANSITIONNAME_LOG, COMMENTS, STEPNAME) VALUES (13481, 13481, 'ADMIN', GETDATE(), 'Approve', 'approved 1348', 'Approve')");
+            // the client reads the run's details, then asks to cancel it: refused (W17), as the web client refuses it
+            Assert.Contains("<ProcessID>13481</ProcessID>", Get("GetWFActionDetails?TokenID=" + Token() + "&InstanceID=1348"));
+            string answer = Get("CancelWorkflow?TokenID=" + Token() + "&InstanceID=1348&Comments=late1348");
+            Assert.Contains("<StatusCode>1</StatusCode>", answer);
+            Assert.DoesNotContain("error was returned", answer);
+        }
+
+        [Fact]
         public void BehindATokenTheApiImportsAFileIntoAFolder()
         {
             string token = Token();
