@@ -164,7 +164,7 @@ namespace RESTMelranex
 
                 if (string.Compare(EncryptString, DBPassword, false) != 0)
                 {
-
+                    EvlaVia.Common.UserAttempt(UserDetail.Rows[0]["USERNAME"].ToString(), "Failed", "Melranex_ExternalAPI");
 
                     objLoginUser = new LoginMember();
                     arrResponse = new ArrayList();
@@ -361,7 +361,7 @@ namespace RESTMelranex
 
                 if (string.Compare(EncryptString, DBPassword, false) != 0)
                 {
-
+                    EvlaVia.Common.UserAttempt(UserDetail.Rows[0]["USERNAME"].ToString(), "Failed", "Melranex_ExternalAPI");
 
                     objLoginUser = new LoginMember();
                     arrResponse = new ArrayList();
