@@ -204,7 +204,7 @@ namespace RESTMelranex
                 {
                     for (int j = 0; j < arrParameter.Count; j++)
                     {
-                        if (arrParameter[j] == arrTagName[i])
+                        if (Equals(arrParameter[j], arrTagName[i]))
                         {
                             arrTagValue[i] = arrayValue[j].ToString();
                             break;
