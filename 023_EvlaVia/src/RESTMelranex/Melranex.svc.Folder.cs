@@ -731,7 +731,7 @@ namespace RESTMelranex
                 {
                     for (int j = 0; j < arrParameter.Count; j++)
                     {
-                        if (arrParameter[j] == arrParam[i])
+                        if (Equals(arrParameter[j], arrParam[i]))
                         {
                             arrValue[i] = arrayValue[j].ToString();
                             break;
