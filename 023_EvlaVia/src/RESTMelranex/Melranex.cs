@@ -250,7 +250,7 @@ namespace RESTMelranex
                 LoginMember objLoginUser = new LoginMember();
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objLoginUser.Result = getAllResponse(arrResponse);
                 return objLoginUser;
             }
@@ -468,7 +468,7 @@ namespace RESTMelranex
                 LoginMember objLoginUser = new LoginMember();
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objLoginUser.Result = getAllResponse(arrResponse);
                 return objLoginUser;
             }
@@ -586,7 +586,7 @@ namespace RESTMelranex
                 LoginMember objLoginUser = new LoginMember();
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objLoginUser.Result = getAllResponse(arrResponse);
                 return objLoginUser;
             }
@@ -639,7 +639,7 @@ namespace RESTMelranex
                 LoginMember objLoginUser = new LoginMember();
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objLoginUser.Result = getAllResponse(arrResponse);
                 return objLoginUser;
             }
@@ -719,7 +719,7 @@ namespace RESTMelranex
 
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objUserdata.Result = getAllResponse(arrResponse);
                 return objUserdata;
             }
@@ -792,7 +792,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objUserdata.Result = getAllResponse(arrResponse);
                 return objUserdata;
             }
@@ -864,7 +864,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objUserdata.Result = getAllResponse(arrResponse);
                 return objUserdata;
             }
@@ -929,7 +929,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objUserdata.Result = getAllResponse(arrResponse);
                 return objUserdata;
             }
@@ -993,7 +993,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objUserdata.Result = getAllResponse(arrResponse);
                 return objUserdata;
             }
