@@ -221,7 +221,7 @@ namespace RESTMelranex
                 LoginMember objLogin = new LoginMember();
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objLogin.Result = getAllResponse(arrResponse);
                 return objLogin;
             }
@@ -426,7 +426,7 @@ namespace RESTMelranex
                 LoginMember objLogin1 = new LoginMember();
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objLogin1.Result = getAllResponse(arrResponse);
                 return objLogin1;
             }
@@ -701,7 +701,7 @@ namespace RESTMelranex
                 LoginMember objLogin1 = new LoginMember();
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objLogin1.Result = getAllResponse(arrResponse);
                 return objLogin1; 
             }
@@ -776,7 +776,7 @@ namespace RESTMelranex
                 LoginMember objLogin = new LoginMember();
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objLogin.Result = getAllResponse(arrResponse);
                 return objLogin;
             }
