@@ -66,7 +66,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 obFD.Result = getAllResponse(arrResponse);
                 return obFD;
             }
@@ -132,7 +132,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 obFD.Result = getAllResponse(arrResponse);
                 return obFD;
             }
@@ -189,7 +189,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 obFD.Result = getAllResponse(arrResponse);
                 return obFD;
             }
@@ -246,7 +246,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 obFD.Result = getAllResponse(arrResponse);
                 return obFD;
             }
@@ -303,7 +303,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 obFD.Result = getAllResponse(arrResponse);
                 return obFD;
             }
@@ -387,7 +387,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 obFD.Result = getAllResponse(arrResponse);
                 return obFD;
             }
@@ -440,7 +440,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 obFD.Result = getAllResponse(arrResponse);
                 return obFD;
             }
@@ -548,7 +548,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 obFD.Result = getAllResponse(arrResponse);
                 return obFD;
             }
@@ -686,7 +686,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 obSM.Result = getAllResponse(arrResponse);
                 return obSM;
             }
@@ -833,7 +833,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 obFD.Result = getAllResponse(arrResponse);
                 return obFD;
             }
