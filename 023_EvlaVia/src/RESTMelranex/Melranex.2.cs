@@ -160,7 +160,7 @@ namespace RESTMelranex
             {
                 arrResponse = new System.Collections.ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 UGResult.Result = getAllResponse(arrResponse);
                 return UGResult;
             }
@@ -387,7 +387,7 @@ namespace RESTMelranex
             {
                 arrResponse = new System.Collections.ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 D_Result.Result = getAllResponse(arrResponse);
                 return D_Result;
             }
