@@ -498,7 +498,7 @@ namespace RESTMelranex
                     UserReturn = new CreateUserReturn();
                     arrResponse = new ArrayList();
                     arrResponse.Add("1");
-                    arrResponse.Add(common_exception_msg + ex.ToString());
+                    arrResponse.Add(common_exception_msg + ex.Message);
                     UserReturn.Result = getAllResponse(arrResponse);
                     return UserReturn;
                 }
@@ -712,7 +712,7 @@ namespace RESTMelranex
                 
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
 
                 DetailInfo.Result = getAllResponse(arrResponse);
                 return DetailInfo;
@@ -896,7 +896,7 @@ namespace RESTMelranex
 
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
 
                 DetailInfo.Result = getAllResponse(arrResponse);
                 
