@@ -127,7 +127,7 @@ namespace RESTMelranex
             {
                 arrResponse = new System.Collections.ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 documents.Result = getAllResponse(arrResponse);
                 return documents;
             }
@@ -187,7 +187,7 @@ namespace RESTMelranex
             {
                 arrResponse = new System.Collections.ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 documents.Result = getAllResponse(arrResponse);
                 return documents;
             }
@@ -248,7 +248,7 @@ namespace RESTMelranex
             {
                 arrResponse = new System.Collections.ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 documents.Result = getAllResponse(arrResponse);
                 return documents;
             }
@@ -309,7 +309,7 @@ namespace RESTMelranex
             {
                 arrResponse = new System.Collections.ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 documents.Result = getAllResponse(arrResponse);
                 return documents;
             }
@@ -393,7 +393,7 @@ namespace RESTMelranex
             {
                 arrResponse = new System.Collections.ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 documents.Result = getAllResponse(arrResponse);
                 return documents;
             }
@@ -473,7 +473,7 @@ namespace RESTMelranex
             {
                 arrResponse = new System.Collections.ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 documents.Result = getAllResponse(arrResponse);
                 return documents;
             }
@@ -529,7 +529,7 @@ namespace RESTMelranex
             {
                 arrResponse = new System.Collections.ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 documents.Result = getAllResponse(arrResponse);
                 return documents;
             }
@@ -587,7 +587,7 @@ namespace RESTMelranex
             {
                 arrResponse = new System.Collections.ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 documents.Result = getAllResponse(arrResponse);
                 return documents;
             }
@@ -642,7 +642,7 @@ namespace RESTMelranex
             {
                 arrResponse = new System.Collections.ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 documents.Result = getAllResponse(arrResponse);
                 return documents;
             }
@@ -697,7 +697,7 @@ namespace RESTMelranex
             {
                 arrResponse = new System.Collections.ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 documents.Result = getAllResponse(arrResponse);
                 return documents;
             }
@@ -800,7 +800,7 @@ namespace RESTMelranex
             {
                 arrResponse = new System.Collections.ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 documents.Result = getAllResponse(arrResponse);
                 return documents;
             }
