@@ -101,7 +101,7 @@ namespace RESTMelranex
                             oRes = new CreateUserReturn();
                             arrResponse = new ArrayList();
                             arrResponse.Add("1");
-                            arrResponse.Add(common_exception_msg + ex.ToString());
+                            arrResponse.Add(common_exception_msg + ex.Message);
                             oRes.Result = getAllResponse(arrResponse);
                             return oRes;
                         }
@@ -340,7 +340,7 @@ namespace RESTMelranex
                 oRes = new CreateUserReturn();
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 oRes.Result = getAllResponse(arrResponse);
                 return oRes;
             }
