@@ -204,8 +204,8 @@ namespace RESTMelranex
                 obj3.Add(objprofile);
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
-                obj3[0].Response = common_exception_msg + ex.ToString();
+                arrResponse.Add(common_exception_msg + ex.Message);
+                obj3[0].Response = common_exception_msg + ex.Message;
                 return obj3;
             }
             finally
@@ -309,7 +309,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 if (connOpened) DB.closeConnection();
                 objp.Result = getAllResponse(arrResponse);
                 return objp;
@@ -379,7 +379,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 if (connOpened) { DB.closeConnection(); DB.Dispose(); }
 
                 objp.Result = getAllResponse(arrResponse);
@@ -503,7 +503,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
 
                 objfolder.Result = getAllResponse(arrResponse);
                 return objfolder;
@@ -618,7 +618,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
 
                 objfolder.Result = getAllResponse(arrResponse);
                 return objfolder;
@@ -720,7 +720,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
 
                 objfolder.Result = getAllResponse(arrResponse);
                 return objfolder;
@@ -790,7 +790,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
 
                 objfolder.Result = getAllResponse(arrResponse);
                 return objfolder;
