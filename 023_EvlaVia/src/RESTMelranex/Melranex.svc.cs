@@ -227,6 +227,7 @@ namespace RESTMelranex
             }
             finally
             {
+                if (DB != null) DB.closeConnection();
                 ResponseFormat = WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
                 WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat); 
             }
@@ -432,6 +433,7 @@ namespace RESTMelranex
             }
             finally
             {
+                if (DB != null) DB.closeConnection();
                 ResponseFormat = WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
                 WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat); 
             }
@@ -707,6 +709,7 @@ namespace RESTMelranex
             }
             finally
             {
+                if (DB != null) DB.closeConnection();
                 ResponseFormat = WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"];
                 WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat); 
             }
