@@ -351,11 +351,13 @@ Module ModMain
         Try
             ' OpenSubKey returns Nothing when the key is absent, so a missing key raises an
             ' exception here. That exception is logged and passed on to the caller.
-            currentUserID = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False).GetValue("SYSLG")
-            sqlInstanceName = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False).GetValue("SQLINSTANCENAME")
+            Using dvsbKey As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False)
+                currentUserID = dvsbKey.GetValue("SYSLG")
+                sqlInstanceName = dvsbKey.GetValue("SQLINSTANCENAME")
 
-            DBName = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB").GetValue("DBNAME")
-            SApwd = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB").GetValue("DBPWD")
+                DBName = dvsbKey.GetValue("DBNAME")
+                SApwd = dvsbKey.GetValue("DBPWD")
+            End Using
             ' CONNECT TO MELRANEX DB
             SApwd = DecryptString(SApwd, "", False)
             strconn = GetSQLConnectionStringBuilder(sqlInstanceName, "DVSBSA", SApwd, DBName, "True", "True",

@@ -244,11 +244,13 @@ Module ModMain
     Public Sub CreateConnection()
         Dim sqlCon As String
         Try
-            currentUserID = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False).GetValue("SYSLG")
-            sqlInstanceName = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False).GetValue("SQLINSTANCENAME")
+            Using dvsbKey As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False)
+                currentUserID = dvsbKey.GetValue("SYSLG")
+                sqlInstanceName = dvsbKey.GetValue("SQLINSTANCENAME")
 
-            DBName = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB").GetValue("DBNAME")
-            SApwd = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB").GetValue("DBPWD")
+                DBName = dvsbKey.GetValue("DBNAME")
+                SApwd = dvsbKey.GetValue("DBPWD")
+            End Using
 
             ' DBPWD holds the password encrypted; it is decrypted before it goes into the
             ' connection string.

@@ -347,10 +347,12 @@ Module ModMain
         Try
             ' If the DVSB key is missing, OpenSubKey returns Nothing and GetValue throws. The
             ' catch then logs the error and rethrows it.
-            currentUserID = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False).GetValue("SYSLG")
-            sqlInstanceName = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False).GetValue("SQLINSTANCENAME")
-            DBName = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB").GetValue("DBNAME")
-            SApwd = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB").GetValue("DBPWD")
+            Using dvsbKey As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False)
+                currentUserID = dvsbKey.GetValue("SYSLG")
+                sqlInstanceName = dvsbKey.GetValue("SQLINSTANCENAME")
+                DBName = dvsbKey.GetValue("DBNAME")
+                SApwd = dvsbKey.GetValue("DBPWD")
+            End Using
             ' The registry holds the password in encrypted form, so it is decrypted before the
             ' connection string is built.
             SApwd = DecryptString(SApwd, "", False)
