@@ -313,8 +313,7 @@ Partial Public Class frmgdpict_scanner
             ' CreateIconIndirect builds the cursor from copies of the two bitmaps, so the handles
             ' from GetHbitmap can be deleted once it returns.
             Dim cursorPtr As IntPtr = CreateIconIndirect(ptr)
-            DestroyIcon(ptr)
-            ' ICON, NOT CURSOR!
+            Marshal.FreeHGlobal(ptr)
             DeleteObject(tmp.hbmMask)
             DeleteObject(tmp.hbmColor)
             Return New System.Windows.Forms.Cursor(cursorPtr)
