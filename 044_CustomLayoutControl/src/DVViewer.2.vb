@@ -180,11 +180,10 @@ Partial Public Class DVViewer
             Return _ReadOnly
         End Get
         Set(ByVal value As Boolean)
-            ' The field stores the negation of the assigned value, and AllowDrop follows the
-            ' field. Assigning True therefore turns dropping off, and the getter then returns
-            ' False.
-            _ReadOnly = Not value
-            GridControl1.AllowDrop = _ReadOnly
+            ' Assigning True stores True and turns dropping off. The getter returns the stored
+            ' flag.
+            _ReadOnly = value
+            GridControl1.AllowDrop = Not _ReadOnly
         End Set
     End Property
 

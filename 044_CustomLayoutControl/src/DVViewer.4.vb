@@ -27,8 +27,6 @@ Partial Public Class DVViewer
         Dim rows = view.GetSelectedRows()
 
         Dim vi As DevExpress.XtraGrid.Views.Base.ViewInfo.BaseViewInfo = view.GetViewInfo()
-        Dim p As Pen = New Pen(Color.Black, 1)
-        p.DashStyle = Drawing2D.DashStyle.Dash
         Dim incValue As Int16 = 4
         If e.Column.FieldName = ImageFieldName Then
             ' This is recomputed on every image draw as half the image height.

@@ -232,7 +232,7 @@ Partial Public Class DVViewer
 
                         endOder = Convert.ToDouble(ChildView.GetRowCellValue(index, PageOrderFieldName))
 
-                        If index - 1 = 0 Then
+                        If index - 1 < 0 Then
                             beginOrder = endOder - 1
                         ElseIf index = 0 Then
                             beginOrder = endOder - 1
@@ -363,7 +363,7 @@ Partial Public Class DVViewer
                                 endOder = Convert.ToDouble(GridView1.GetRowCellValue(GridView1.FocusedRowHandle + 1, DocOrderFieldName))
                             End If
                         Case "Before"
-                            If GridView1.FocusedRowHandle = 0 Or GridView1.FocusedRowHandle + 1 = GridView1.RowCount Then
+                            If GridView1.FocusedRowHandle = 0 Then
                                 endOder = Convert.ToDouble(GridView1.GetRowCellValue(GridView1.FocusedRowHandle, DocOrderFieldName))
                                 beginOrder = endOder - 1
                             Else
@@ -380,6 +380,7 @@ Partial Public Class DVViewer
                     doctable = ds.Tables(ChildTableName).Clone
                     doctable.DefaultView.Sort = PageOrderFieldName
                     Dim tmpfilename As String
+                    Dim docOrder As Double = beginOrder
 
                     For i As Integer = 0 To dtCopyPaste.Rows.Count - 1
 
@@ -396,7 +397,8 @@ Partial Public Class DVViewer
                             EndIndex = newDocID
                             Dr = ds.Tables(MasterTableName).NewRow
                             Dr.Item(MasterTablePKName) = EndIndex
-                            Dr.Item(DocOrderFieldName) = beginOrder + orderIncrement
+                            docOrder += orderIncrement
+                            Dr.Item(DocOrderFieldName) = docOrder
                             ' The display name is the resource text followed by the new key.
                             Dr.Item(DocFieldName) = My.Resources.document + Dr.Item(MasterTablePKName).ToString
                             ds.Tables(MasterTableName).Rows.Add(Dr)

@@ -268,7 +268,7 @@ Partial Public Class DVViewer
             ' The cursor's hotspot comes from _gHotSpotPt, so CreateCursor must set it before
             ' calling here. fIcon = False makes the result a cursor rather than an icon.
             Dim cursorHandle As IntPtr = CreateIconIndirect(pIcoInfo)
-            DestroyIcon(pIcoInfo)
+            Marshal.FreeHGlobal(pIcoInfo)
             ' GetHbitmap creates new GDI bitmaps on each call. CreateIconIndirect keeps its own
             ' copies, so these bitmaps can be deleted right after.
             DeleteObject(curInfo.hbmMask)
