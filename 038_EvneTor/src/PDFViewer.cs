@@ -1156,7 +1156,7 @@ namespace EvneTor
                         return;
                     }
 
-                    var fileDialog = new SaveFileDialog();
+                    using var fileDialog = new SaveFileDialog();
                     fileDialog.Filter = "PDF files (*.pdf)|*.pdf";
                     // The filter lists a single entry.
                     fileDialog.FilterIndex = 2;
