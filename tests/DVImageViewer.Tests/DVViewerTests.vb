@@ -50,4 +50,20 @@ Public Class DVViewerTests
         Assert.Equal({2}, ds.Tables("Page").Rows.Cast(Of DataRow).Select(Function(r) CInt(r("PageId"))).ToArray())
         Assert.Single(deleted)
     End Sub
+
+    ' The page table keyed as the host keys it; the second page sits a quarter step after the first.
+    <Fact>
+    Public Sub APagePastedBeforeTheSecondPageComesAfterTheFirst()
+        Dim ds As DataSet = Nothing
+        Dim v As DVViewer = Viewer(3, ds)
+        Dim pg As DataTable = ds.Tables("Page")
+        pg.PrimaryKey = {pg.Columns("PageId")}
+        pg.Rows.Find(2)("PageOrder") = 1.25
+        v.FillGallery(DVViewer.SelectDocPosition.MoveFirst)
+        v.SetPageFocus(1, 3)
+        v.PerformCutCopyOperation(DVViewer.CutCopyPasteOperationMode.Cut)
+        v.SetPageFocus(1, 2)
+        v.PerformPasteOperation(2, "Document 2")
+        Assert.Equal({1, 3, 2}, pg.Select("DocId=1", "PageOrder").Select(Function(r) CInt(r("PageId"))).ToArray())
+    End Sub
 End Class
