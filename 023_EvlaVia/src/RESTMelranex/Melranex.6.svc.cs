@@ -264,7 +264,6 @@ namespace RESTMelranex
             DB.OpenConnection();
             try
             {
-                ReplaceSpecialSQLCharacters(ref username);
                 string sqlstr = "SELECT USERID FROM USERMASTER WHERE FULLNAME='" + username.Replace("'", "''") + "' AND DELFLAG=1";
                 System.Data.DataTable dt = DB.cmdDataTable(sqlstr);
                 if (dt.Rows.Count > 0)
@@ -291,7 +290,6 @@ namespace RESTMelranex
             DB.OpenConnection();
             try
             {
-                ReplaceSpecialSQLCharacters(ref indexname);
                 string sqlstr = "SELECT PROPERTYID, DATATYPE FROM PROPERTIES WHERE PROPERTYNAME='" + indexname.Replace("'", "''") + "'";
                 System.Data.DataTable dt = DB.cmdDataTable(sqlstr);
                 if (dt.Rows.Count > 0)
