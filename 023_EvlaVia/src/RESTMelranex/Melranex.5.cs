@@ -735,7 +735,7 @@ namespace RESTMelranex
             LoginDetails objLoginDetails = new LoginDetails();
             try
             {
-                if (cacheExist(TokenID) == false)
+                if (cacheExist(TokenID) == false || GetLoginDetail(TokenID) == null)
                 {
                     arrResponse = new ArrayList();
                     arrResponse.Add("1");
