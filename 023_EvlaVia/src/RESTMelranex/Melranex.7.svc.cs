@@ -29,7 +29,7 @@ namespace RESTMelranex
             LoginDetails objLoginDetail = new LoginDetails();
             try
             {
-                if (cacheExist(TokenID) == false)
+                if (cacheExist(TokenID) == false || GetLoginDetail(TokenID) == null)
                 {
                     arrResponse = new System.Collections.ArrayList();
                     arrResponse.Add("1");
