@@ -55,7 +55,7 @@ namespace RESTMelranex
             {
                 // The session token is checked before any parsing or database work, so an invalid
                 // token never reaches the queries.
-                if (cacheExist(TokenID) == false)
+                if (cacheExist(TokenID) == false || GetLoginDetail(TokenID) == null)
                 {
                     arrResponse = new System.Collections.ArrayList();
                     arrResponse.Add("1");
