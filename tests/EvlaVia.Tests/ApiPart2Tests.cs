@@ -208,5 +208,19 @@ namespace EvlaVia.Tests
             Assert.Contains(@"<Location>Projects\plan.txt</Location>", folder);
             Assert.Contains("the plan", folder);
         }
+
+        [Fact]
+        public void BehindATokenTheApiSearchesByTwoIndexesWhenTheSecondGivesNoCondition()
+        {
+            Sql("INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE) VALUES ('PP1346', 'Region1346', 'TEXT'), ('PQ1346', 'Team1346', 'TEXT')");
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILEDELETEFLAG) VALUES ('FL13460001', 'report1346.txt', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 'N')");
+            Sql("INSERT INTO FILEPROPERTIES (FILEID, PROPERTYID, PROPERTYVALUE) VALUES ('FL13460001', 'PP1346', 'North'), ('FL13460001', 'PQ1346', 'Blue')");
+            // a condition may be left empty (the criteria are then joined by AND)
+            string criteria = "<Criteria><Criterion><IndexName>Region1346</IndexName><Condition></Condition><ComparisionCriteria></ComparisionCriteria><IndexValue>North</IndexValue><ProfileName></ProfileName></Criterion>"
+                + "<Criterion><IndexName>Team1346</IndexName><Condition></Condition><ComparisionCriteria></ComparisionCriteria><IndexValue>Blue</IndexValue><ProfileName></ProfileName></Criterion></Criteria>";
+            string found = Get("SearchByProfile?TokenID=" + Token() + "&ProfileData=" + System.Uri.EscapeDataString(criteria) + "&LookIn=&SearchFor=FILES");
+            Assert.Contains("<StatusCode>0</StatusCode>", found);
+            Assert.Contains("<FFID>FL13460001</FFID>", found);
+        }
     }
 }
