@@ -222,5 +222,18 @@ namespace EvlaVia.Tests
             Assert.Contains("<StatusCode>0</StatusCode>", found);
             Assert.Contains("<FFID>FL13460001</FFID>", found);
         }
+
+        [Fact]
+        public void BehindATokenTheApiSearchesAUserGroupIndexByAGroupNameWithAnUnderscore()
+        {
+            Sql("INSERT INTO GROUPMASTER (GROUPID, GROUPNAME) VALUES ('GR0346', 'Sales_1346')");
+            Sql("INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE) VALUES ('PR1346', 'Owner1346', 'USERGROUP')");
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILEDELETEFLAG) VALUES ('FL13460002', 'deal1346.txt', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 'N')");
+            Sql("INSERT INTO FILEPROPERTIES (FILEID, PROPERTYID, PROPERTYVALUE) VALUES ('FL13460002', 'PR1346', 'GR0346')");
+            string criteria = "<Criteria><Criterion><IndexName>Owner1346</IndexName><Condition></Condition><ComparisionCriteria></ComparisionCriteria><IndexValue>Sales_1346</IndexValue><ProfileName></ProfileName></Criterion></Criteria>";
+            string found = Get("SearchByProfile?TokenID=" + Token() + "&ProfileData=" + System.Uri.EscapeDataString(criteria) + "&LookIn=&SearchFor=FILES");
+            Assert.Contains("<StatusCode>0</StatusCode>", found);
+            Assert.Contains("<FFID>FL13460002</FFID>", found);
+        }
     }
 }
