@@ -474,9 +474,9 @@ namespace RESTMelranex
                         dtProperty = (DataTable)ExecuteStoreProcedureDV_Mobile_All(arrParams, arrVals, "DT");
                         try
                         {
-                            // IndexValues is XML. Parsing a null or malformed string throws, and
-                            // the catch below turns that into an empty index list instead of
-                            // failing the request.
+                            // IndexValues is XML. Parsing a null or empty string throws, and the
+                            // catch below turns that into an empty index list; malformed values
+                            // fail the request.
                             XDocument xd = XDocument.Parse(objNewFolder.IndexValues);
                             DataSet ds = new DataSet();
                             ds.ReadXml(xd.CreateReader());
@@ -567,7 +567,9 @@ namespace RESTMelranex
                         }
                         catch (Exception)
                         {
-                            // A parse failure clears both lists together, so they never get out of
+                            if (!string.IsNullOrEmpty(objNewFolder.IndexValues))
+                                throw;
+                            // No values clears both lists together, so they never get out of
                             // step.
                             strProfileIDs = "";
                             strProfileValues = "";
