@@ -177,7 +177,7 @@ namespace RESTMelranex
                             if (UserID == null) prmvalue.Add("UR0001");
                             else prmvalue.Add(UserID);
 
-                            TotalProfile = new DataView(DB.storeProcedureDataTable("API_POSTVALUES", prmname, prmvalue), "PROFILEID = '" + ProfileID + "'", "PROFILEID", DataViewRowState.CurrentRows).Table.Rows.Count;
+                            TotalProfile = new DataView(DB.storeProcedureDataTable("API_POSTVALUES", prmname, prmvalue), "PROFILEID = '" + ProfileID + "'", "PROFILEID", DataViewRowState.CurrentRows).Count;
                         }
                         // An empty ProfileID means the file is stored with null PROFILEID,
                         // PROPERTYIDS and PROPERTYVALS. This happens when the name was unknown or
