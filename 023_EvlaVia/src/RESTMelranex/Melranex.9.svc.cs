@@ -205,7 +205,7 @@ namespace RESTMelranex
                 }
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objSearchResults.Result = getAllResponse(arrResponse);
                 return objSearchResults;
             }
@@ -414,7 +414,7 @@ namespace RESTMelranex
                 }
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objSearchResults.Result = getAllResponse(arrResponse);
                 return objSearchResults;
             }
