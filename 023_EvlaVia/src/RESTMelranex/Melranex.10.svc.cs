@@ -272,7 +272,7 @@ namespace RESTMelranex
             }
             catch (Exception exception)
             {
-                // Every exception becomes result code "1", with the full exception text appended
+                // Every exception becomes result code "1", with the exception's message appended
                 // to the common message, instead of a transport-level fault.
                 if (DB != null)
                 {
@@ -280,7 +280,7 @@ namespace RESTMelranex
                 }
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + exception.ToString());
+                arrResponse.Add(common_exception_msg + exception.Message);
                 res.Result = getAllResponse(arrResponse);
                 return res;
             }
@@ -409,7 +409,7 @@ namespace RESTMelranex
                 }
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + exception.ToString());
+                arrResponse.Add(common_exception_msg + exception.Message);
                 res.Result = getAllResponse(arrResponse);
                 return res;
             }
@@ -637,15 +637,15 @@ namespace RESTMelranex
             }
             catch (Exception exception)
             {
-                // Failures are reported in the response body as result code "1" with the exception
-                // text, the same way as the other searches.
+                // Failures are reported in the response body as result code "1" with the exception's
+                // message, the same way as the other searches.
                 if (DB != null)
                 {
                     DB.closeConnection();
                 }
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + exception.ToString());
+                arrResponse.Add(common_exception_msg + exception.Message);
                 res.Result = getAllResponse(arrResponse);
                 return res;
             }
