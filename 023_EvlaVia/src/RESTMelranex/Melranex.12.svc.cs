@@ -315,7 +315,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 ResultSearchMembers.Result = getAllResponse(arrResponse);
                 return ResultSearchMembers;
             }
