@@ -656,7 +656,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 FlagResult.Result = getAllResponse(arrResponse);
                 return FlagResult;
             }
@@ -750,7 +750,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 SetDescriptionResult.Result = getAllResponse(arrResponse);
                 return SetDescriptionResult;
             }
@@ -869,7 +869,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 SetDocNotesResult.Result = getAllResponse(arrResponse);
                 return SetDocNotesResult;
             }
