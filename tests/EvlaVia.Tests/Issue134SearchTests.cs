@@ -3,8 +3,8 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 134: the REST API's searches behind a token - the search by modified days without a date range
-    /// (Days -99).</summary>
+    /// <summary>Issue 134: the REST API behind a token - the search by modified days without a date range
+    /// (Days -99), and a download refused with its reason.</summary>
     [Collection("site")]
     public class Issue134SearchTests
     {
@@ -27,6 +27,15 @@ namespace EvlaVia.Tests
             string found = Get("SearchByModifiedDays?TokenID=" + Token() + "&Days=-99&LookIn=Cab1347&SearchFor=FILES");
             Assert.Contains("<StatusCode>0</StatusCode>", found);
             Assert.Contains("<FFID>FL13470000</FFID>", found);
+        }
+
+        [Fact]
+        public void ADownloadWithAnUnknownTokenIsRefused()
+        {
+            // an empty answer is no file: the status tells the client why (not 401, which the site's forms login turns into a
+            // redirect to its login page)
+            HttpResponseMessage download = http.GetAsync(site.Url + "MelranexAPI/DownloadFile?TokenID=no-token-1347&FileID=FL00000001").Result;
+            Assert.Equal(System.Net.HttpStatusCode.Forbidden, download.StatusCode);
         }
     }
 }
