@@ -122,7 +122,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objFileFolders.Result = getAllResponse(arrResponse);
                 return objFileFolders;
             }
@@ -232,7 +232,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objFileFolders.Result = getAllResponse(arrResponse);
                 return objFileFolders;
             }
@@ -284,7 +284,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objFileFolders.Result = getAllResponse(arrResponse);
                 return objFileFolders;
             }
@@ -548,7 +548,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objFlag.Result = getAllResponse(arrResponse);
                 return objFlag;
             }
@@ -622,7 +622,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objFileFolders.Result = getAllResponse(arrResponse);
                 return objFileFolders;
             }
@@ -709,7 +709,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objFileFolders.Result = getAllResponse(arrResponse);
                 return objFileFolders;
             }
@@ -839,7 +839,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objFileFolders.Result = getAllResponse(arrResponse);
                 return objFileFolders;
             }

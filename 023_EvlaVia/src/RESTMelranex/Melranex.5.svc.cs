@@ -201,7 +201,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + e.ToString());
+                arrResponse.Add(common_exception_msg + e.Message);
                 FF.Result = getAllResponse(arrResponse);
                 return FF;
             }
@@ -304,7 +304,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + e.ToString());
+                arrResponse.Add(common_exception_msg + e.Message);
                 FF.Result = getAllResponse(arrResponse);
                 return FF;
             }
@@ -391,7 +391,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + e.ToString());
+                arrResponse.Add(common_exception_msg + e.Message);
                 FF.Result = getAllResponse(arrResponse);
                 return FF;
             }
@@ -470,7 +470,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + e.ToString());
+                arrResponse.Add(common_exception_msg + e.Message);
                 FF.Result = getAllResponse(arrResponse);
                 return FF;
             }
@@ -563,7 +563,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + e.ToString());
+                arrResponse.Add(common_exception_msg + e.Message);
                 FF.Result = getAllResponse(arrResponse);
                 return FF;
             }
@@ -763,7 +763,7 @@ namespace RESTMelranex
                     LM = new LoginMember();
                     arrResponse = new ArrayList();
                     arrResponse.Add("1");
-                    arrResponse.Add(common_exception_msg + e.ToString());
+                    arrResponse.Add(common_exception_msg + e.Message);
                     LM.Result = getAllResponse(arrResponse);
                     return LM;
                 }

@@ -131,7 +131,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 oFilederders.Result = getAllResponse(arrResponse);
                 return oFilederders;
             }
@@ -289,7 +289,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 oFilederders.Result = getAllResponse(arrResponse);
                 return oFilederders;
             }
@@ -352,7 +352,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 oFilederders.Result = getAllResponse(arrResponse);
                 return oFilederders;
             }
@@ -473,7 +473,7 @@ namespace RESTMelranex
                 sPID = "";
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 oFilederders.Result = getAllResponse(arrResponse);
                 return oFilederders;
             }
@@ -621,7 +621,7 @@ namespace RESTMelranex
                 sPID = "";
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 oFilederders.Result = getAllResponse(arrResponse);
                 return oFilederders;
             }
@@ -684,7 +684,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 oFilederders.Result = getAllResponse(arrResponse);
                 return oFilederders;
             }
@@ -725,7 +725,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 oFilederders.Result = getAllResponse(arrResponse);
                 return oFilederders;
             }
@@ -806,7 +806,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 oFilederders.Result = getAllResponse(arrResponse);
                 return oFilederders;
             }

@@ -161,7 +161,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objFileFolders.Result = getAllResponse(arrResponse);
                 return objFileFolders;
             }
@@ -247,7 +247,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objEventnotification.Result = getAllResponse(arrResponse);
                 return objEventnotification;
             }
@@ -635,7 +635,7 @@ namespace RESTMelranex
             {
                 Response response = new Response();
                 response.status_code = "1";
-                response.res = common_exception_msg + ex.ToString();
+                response.res = common_exception_msg + ex.Message;
                 return response;
             }
         }

@@ -263,7 +263,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objResult.Result = getAllResponse(arrResponse);
                 try { if (DB != null) DB.closeConnection(); } catch { }
                 return objResult;
@@ -511,7 +511,7 @@ namespace RESTMelranex
             {
                 arrResponse = new ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + ex.ToString());
+                arrResponse.Add(common_exception_msg + ex.Message);
                 objResult.Result = getAllResponse(arrResponse);
                 try { if (DB != null) DB.closeConnection(); } catch { }
                 return objResult;

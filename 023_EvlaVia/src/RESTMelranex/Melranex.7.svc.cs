@@ -264,7 +264,7 @@ namespace RESTMelranex
 
                 arrResponse = new System.Collections.ArrayList();
                 arrResponse.Add("1");
-                arrResponse.Add(common_exception_msg + e.ToString());
+                arrResponse.Add(common_exception_msg + e.Message);
                 objSearchResult.Result = getAllResponse(arrResponse);
                 return objSearchResult;
             }

@@ -667,9 +667,9 @@ namespace RESTMelranex
             {
                 arrResponse = new System.Collections.ArrayList();
                 arrResponse.Add("1");
-                // Every failure is returned as code 1 with the full exception text appended, and
+                // Every failure is returned as code 1 with the exception message appended, and
                 // is not rethrown.
-                arrResponse.Add(common_exception_msg + Ex.ToString());
+                arrResponse.Add(common_exception_msg + Ex.Message);
                 SM.Result = getAllResponse(arrResponse);
                 return SM;
             }
