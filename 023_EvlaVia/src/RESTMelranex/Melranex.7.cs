@@ -49,9 +49,8 @@ namespace RESTMelranex
                 Param_FldrWhere = "";
                 string Param_Through_str;
                 int total_rec;
-                // -99 is the only value that skips the date filter. It then leaves Param_DocWhere
-                // empty, so the content query ends in "AND  ORDER BY" and the database call fails
-                // into the catch block.
+                // -99 is the only value that skips the date filter: Param_DocWhere and
+                // Param_FldrWhere then hold an always-true condition.
                 if (Param_Days != -99)
                 {
                     // The window starts at midnight of the day Days days before today and runs to
@@ -67,6 +66,11 @@ namespace RESTMelranex
                         Param_FldrWhere = "(F.FOLDERCREATEDATE BETWEEN '" + Param_From_str + "' AND '" + Param_Through_str + "')";
                     }
 
+                }
+                else
+                {
+                    Param_DocWhere = "(1=1)";
+                    Param_FldrWhere = "(1=1)";
                 }
                 DB = new clsSQLDBOperation(connStr);
                 DB.OpenConnection();
