@@ -184,9 +184,9 @@ Partial Public Class ProfileProperty
             drowfl("DIR") = ReplaceLastOccurrence(drowfl("DIR").ToString, strOldFolderName, strnew)
             Dim row_count = dtdocids.Count() - 1
             For k = 0 To row_count
-                ' Rows whose DIR begins with the old path are moved, except the one whose PATH
-                ' equals the renamed folder's own PATH.
-                If dtdocids(k)("DIR").ToString.StartsWith(strOldFolderPath) And dtdocids(k)("PATH") <> strprofPath Then
+                ' Rows whose DIR is the old path or lies under it are moved, except the one whose
+                ' PATH equals the renamed folder's own PATH.
+                If (dtdocids(k)("DIR").ToString = strOldFolderPath OrElse dtdocids(k)("DIR").ToString.StartsWith(strOldFolderPath & "\")) And dtdocids(k)("PATH") <> strprofPath Then
                     ' The match is a prefix, so the first occurrence is at the start, e.g.
                     ' "Root\Docs\Sub" becomes "Root\Archive\Sub" when "Root\Docs" becomes
                     ' "Root\Archive".
