@@ -134,14 +134,18 @@ Partial Public Module MainModule
             blnMSOfficeRmvLocalSave = CType(objDB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='MSOFFICERMVLOCALSAVE'", False), Boolean)
             blnMSOfficeSaveOverride = CType(objDB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='MSOFFICESAVEOVERRIDE'", False), Boolean)
 
-            Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", True).SetValue("MSOFFICERMVLOCALSAVE", blnMSOfficeRmvLocalSave.ToString)
-            Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", True).SetValue("MSOFFICESAVEOVERRIDE", blnMSOfficeSaveOverride.ToString)
+            Using regKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", True)
+                regKey.SetValue("MSOFFICERMVLOCALSAVE", blnMSOfficeRmvLocalSave.ToString)
+                regKey.SetValue("MSOFFICESAVEOVERRIDE", blnMSOfficeSaveOverride.ToString)
+            End Using
 
         Catch ex As Exception
             ' The registry holds "True"/"False" strings, which are converted back to Boolean on
             ' assignment.
-            blnMSOfficeRmvLocalSave = Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", False).GetValue("MSOFFICERMVLOCALSAVE").ToString
-            blnMSOfficeSaveOverride = Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", False).GetValue("MSOFFICESAVEOVERRIDE").ToString
+            Using regKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", False)
+                blnMSOfficeRmvLocalSave = regKey.GetValue("MSOFFICERMVLOCALSAVE").ToString
+                blnMSOfficeSaveOverride = regKey.GetValue("MSOFFICESAVEOVERRIDE").ToString
+            End Using
             WriteLogServer(ex.ToString)
             If show_error Then
                 MessageBox.Show(ex.ToString)
@@ -243,7 +247,7 @@ Partial Public Module MainModule
                         listImageData.Add(strFileID)
                         listDataSize.Add(1)
                         listFieldTypes.Add(SqlDbType.VarChar)
-                        listLengths.Add(10)
+                        listLengths.Add(strFileID.Length)
 
                         '1 / 15 / 2021 Bug#6858  Cannot open the files due to "Uploaded File Lost" Messages
                         listImageName.Add("FILEOFFSET")
@@ -288,7 +292,7 @@ Partial Public Module MainModule
                         listImageData.Add(strFileID)
                         listDataSize.Add(1)
                         listFieldTypes.Add(SqlDbType.VarChar)
-                        listLengths.Add(10)
+                        listLengths.Add(strFileID.Length)
 
                         listImageName.Add("FILEOFFSET")
                         listImageData.Add(il_counter)
