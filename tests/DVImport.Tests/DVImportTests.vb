@@ -181,6 +181,25 @@ Public Class DVImportTests
         SqlServerFixture.Scalar("DELETE FROM CONTAINER")
     End Sub
 
+    ' Remove on a folder of the list takes that folder and its files only: a folder beside it whose name begins with the
+    ' same letters (Plan, Plans) stays listed.
+    <Fact>
+    Public Sub RemovingAFolderKeepsASiblingWhoseNameBeginsWithItsName()
+        NewFile(Path.Combine("Site", "Plan", "ground.txt"), "ground")
+        NewFile(Path.Combine("Site", "Plans", "roof.txt"), "roof")
+        Dim listed As String() = Nothing
+        Using bx As New Boxes
+            bx.On(Of frmAddFileFolder)(Sub(f)
+                                           f.trvAdd.FocusedNode = f.trvAdd.FindNodeByFieldValue("PATH", Path.Combine(dir, "Site", "Plan"))
+                                           f.btnRemove.PerformClick()
+                                           listed = f.dsTree.Tables("SOURCE").Rows.Cast(Of DataRow).Select(Function(r) r("NAME").ToString).OrderBy(Function(n) n, StringComparer.Ordinal).ToArray
+                                           f.cmdCancel.PerformClick()
+                                       End Sub)
+            Call New clsIPC().MessageParse("SENDTODVSB?" & Path.Combine(dir, "Site"))
+        End Using
+        Assert.Equal({"Plans", "Site", "roof.txt"}, listed)
+    End Sub
+
     ' A name the folder already holds gets a number; a user without the right to add files is refused.
     <Fact>
     Public Sub ADuplicateNameIsNumberedAndAUserWithoutRightsIsRefused()
