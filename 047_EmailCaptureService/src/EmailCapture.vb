@@ -1544,7 +1544,7 @@ Public Class EmailCapture
                     If pdfPageID <> 0 Then
                         Outimage = New System.Drawing.Bitmap(GdPictureImaging.GetBitmapFromGdPictureImage(pdfPageID))
                         Outimage.Save(Stream, System.Drawing.Imaging.ImageFormat.Png)
-                        ReDim outbyte(CInt(Stream.Length))
+                        ReDim outbyte(CInt(Stream.Length) - 1)
                         Stream.Position = 0
                         Stream.Read(outbyte, 0, CInt(Stream.Length))
                         Stream.Close()
@@ -1567,7 +1567,7 @@ Public Class EmailCapture
 
                         Outimage = New System.Drawing.Bitmap(GdPictureImaging.GetBitmapFromGdPictureImage(pdfPageID))
                         Outimage.Save(Stream, System.Drawing.Imaging.ImageFormat.Png)
-                        ReDim outbyte(CInt(Stream.Length))
+                        ReDim outbyte(CInt(Stream.Length) - 1)
                         Stream.Position = 0
                         Stream.Read(outbyte, 0, CInt(Stream.Length))
                         Stream.Close()
