@@ -281,11 +281,11 @@ Partial Public NotInheritable Class ThisAddIn
                     ' closing workbook being the active one. CheckInFile closes the workbook
                     ' itself, which is why Excel's close is cancelled here. blnCheckinClose stays
                     ' True during that close, so this handler does not start a second check-in.
-                    CheckInFile(blnCheckinClose)
+                    Dim blnCheckedIn As Boolean = CheckInFile(blnCheckinClose)
                     Cancel = True
                     ' The ribbon is reset to the no-document state only when this was the last
                     ' workbook and the check-in reply was not a failure.
-                    If ((Application.Workbooks.Count = 1) And CheckInFailed = False) Then
+                    If ((Application.Workbooks.Count = 0) And CheckInFailed = False) Then
                         IsbtnCheckin_enabled = False
                         IsbtnCheckout_enabled = True
                         IsbtnPanel_enabled = False
@@ -295,9 +295,9 @@ Partial Public NotInheritable Class ThisAddIn
                         IsbtnSaveasNew_enabled = False
                         ribbonObj.InvalidateRibbon()
                     Else
-                        If Not Cancel Then
+                        If blnCheckedIn Then
                             Try
-                                RemoveHashTableData(ArrOpenDocument, Wb.FullName, False)
+                                RemoveHashTableData(ArrOpenDocument, fname, False)
                             Catch ex As Exception
                             End Try
                         End If
@@ -402,6 +402,7 @@ Partial Public NotInheritable Class ThisAddIn
                 End If
             End If
             ribbonObj.InvalidateRibbon()
+            Application.EnableEvents = True
 
         Catch ex As Exception
             GalbeRio.ModMain.WriteLog(ex.ToString)
@@ -536,6 +537,8 @@ Partial Public NotInheritable Class ThisAddIn
             Using sfd As New SaveFileDialog()
                 If sfd.ShowDialog() = DialogResult.OK Then
                     Application.ActiveWorkbook.SaveAs(sfd.FileName)
+                Else
+                    blnCallfromSaveLocal = False
                 End If
             End Using
             Return True
@@ -708,6 +711,7 @@ Partial Public NotInheritable Class ThisAddIn
             Dim fPath As String = Application.ActiveWorkbook.FullName
             blnCheckinClose = True
             Application.ActiveWorkbook.Close()
+            blnCheckinClose = False
 
             DVImport.MainModule.Main(New String(0) {})
             Dim objIPC As New DVImport.clsIPC()
@@ -728,7 +732,7 @@ Partial Public NotInheritable Class ThisAddIn
         Try
             If Not check_DV_Before(True) Then Return False
 
-            SavetoMelranex("SN")
+            Return SavetoMelranex("SN")
         Catch ex As Exception
             SaveasNewFile = False
             GalbeRio.ModMain.WriteLog(ex.ToString)
@@ -918,6 +922,7 @@ Partial Public NotInheritable Class ThisAddIn
                     If strArrIPC.Length > 0 Then
                         MessageBox.Show(My.Resources.FileImprtMsg, GalbeRio.ModMain.strDVTitleClient, MessageBoxButtons.OK)
                         System.IO.Directory.Delete(System.IO.Path.GetDirectoryName(sNonExcelFileSave), True)
+                        Return True
                     End If
                 End If
             Else
@@ -934,6 +939,7 @@ Partial Public NotInheritable Class ThisAddIn
                     If strArrIPC.Length > 0 Then
                         MessageBox.Show(My.Resources.FileImprtMsg, GalbeRio.ModMain.strDVTitleClient, MessageBoxButtons.OK)
                         System.IO.Directory.Delete(System.IO.Path.GetDirectoryName(sNonExcelFileSave), True)
+                        Return True
                     End If
                 End If
             End If

@@ -107,7 +107,7 @@ Public MustInherit Class OfficeAddInTests
         Assert.Equal(1, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM CONTAINER")))
         Assert.Equal("UR0001", CStr(SqlServerFixture.Scalar("SELECT CHECKOUTBY FROM CONTAINER WHERE FILEID=@p0", id)))
         ActiveFile.Close()
-        SqlServerFixture.Scalar("DELETE FROM CONTAINER")
+        SqlServerFixture.Scalar("DELETE FROM CONTAINER; DELETE FROM FILEVERSION")
     End Sub
 
     <Fact>
