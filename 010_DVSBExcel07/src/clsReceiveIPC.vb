@@ -10,7 +10,7 @@ Public Class clsReceiveIPC
 
 	Public Sub Dispose() Implements IDisposable.Dispose
 		If Not (Me.Handle.Equals(IntPtr.Zero)) Then
-			Me.ReleaseHandle()
+			Me.DestroyHandle()
 		End If
 	End Sub
 #Region "Global Variables"
@@ -50,7 +50,7 @@ Public Class clsReceiveIPC
 							Globals.ThisAddIn.Application.Workbooks(i).SaveAs(arrMessage(2).ToString(), Missing.Value, Missing.Value, Missing.Value, Missing.Value, Missing.Value, , Missing.Value, Missing.Value, Missing.Value, Missing.Value, Missing.Value)
 						End If
 						Globals.ThisAddIn.Application.Workbooks(i).Activate()
-						AddHashTableData(ModMain.ArrCheckOutDocument, GalbeRio.ModMain.RemovePeriodFromFolderName(arrMessage(2).ToString()), arrMessage(3))
+						If Not (arrMessage(2).Trim() = "") Then AddHashTableData(ModMain.ArrCheckOutDocument, GalbeRio.ModMain.RemovePeriodFromFolderName(arrMessage(2).ToString()), arrMessage(3))
 						ModMain.IsbtnSave_enabled = False
 						ModMain.IsbtnCheckin_enabled = True
 						ModMain.IsbtnCheckout_enabled = False
@@ -153,7 +153,8 @@ Public Class clsReceiveIPC
 					Try
 						Globals.ThisAddIn.Application.Workbooks.Open(GalbeRio.ModMain.RemovePeriodFromFolderName(arrMessage(2).ToString()))
 					Catch ex As Exception
-
+						MsgBox(ex.Message, MsgBoxStyle.Critical, GalbeRio.ModMain.strDVTitleClient)
+						Exit Sub
 					End Try
 				End If
 				For i = 1 To Globals.ThisAddIn.Application.Workbooks.Count
