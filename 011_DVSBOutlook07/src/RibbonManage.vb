@@ -25,7 +25,9 @@ Public Class RibbonManage
         Dim xml As String
         Try
 
-            Dim objVersion As String = CStr(Registry.ClassesRoot.OpenSubKey("WORD.APPLICATION\CURVER")?.GetValue(""))
+            Using verKey As RegistryKey = Registry.ClassesRoot.OpenSubKey("WORD.APPLICATION\CURVER")
+                Dim objVersion As String = CStr(verKey?.GetValue(""))
+            End Using
 
             If ribbonID = "Microsoft.Outlook.Explorer" Then
                 xml = GetResourceText("DVSBOutlook07.RibbonExplorer.xml")
@@ -95,7 +97,8 @@ Public Class RibbonManage
                     ' attachments, the loop stops at i = 2.
                     For i As Integer = 1 To Globals.ThisAddIn.currentExplorer.Selection.Count
 
-                        If CType(Globals.ThisAddIn.currentExplorer.Selection(i), Outlook.MailItem).Attachments.Count > 0 Then
+                        Dim lMail As Outlook.MailItem = TryCast(Globals.ThisAddIn.currentExplorer.Selection(i), Outlook.MailItem)
+                        If lMail IsNot Nothing AndAlso lMail.Attachments.Count > 0 Then
                             Return True
                         End If
                     Next
@@ -255,14 +258,10 @@ Public Class RibbonManage
 
         Try
             If objUserDefaults.GetTagCodeValue(UserSettings.UserProperty.PK_ArchiveAttachment, Nothing) Then
-                For i As Integer = 1 To Globals.ThisAddIn.Application.ActiveExplorer().Selection.Count
-                    lArray.Add(Globals.ThisAddIn.Application.ActiveInspector.CurrentItem)
-                Next
+                lArray.Add(Globals.ThisAddIn.Application.ActiveInspector.CurrentItem)
                 Globals.ThisAddIn.SaveEmailsandAttachments(lArray)
             Else
-                For i As Integer = 1 To Globals.ThisAddIn.Application.ActiveExplorer().Selection.Count
-                    lArray.Add(Globals.ThisAddIn.Application.ActiveInspector.CurrentItem)
-                Next
+                lArray.Add(Globals.ThisAddIn.Application.ActiveInspector.CurrentItem)
                 Globals.ThisAddIn.SaveItemsToMelranex(lArray)
             End If
 
@@ -316,8 +315,9 @@ Public Class RibbonManage
     Public Sub optionForm(ByVal control As IRibbonControl)
         Try
             If Not check_DV_Before() Then Exit Sub
-            Dim f As New frmOption
-            f.ShowDialog()
+            Using f As New frmOption
+                f.ShowDialog()
+            End Using
         Catch ex As Exception
             GalbeRio.ModMain.WriteLogServer(ex.ToString)
             If GalbeRio.ModMain.show_error Then
