@@ -57,6 +57,10 @@ Public Class frmIgnoreList
                 Exit Sub
             End If
 
+            If Not (CBool(gvIgnoreList.GetRowCellValue(gvIgnoreList.FocusedRowHandle, "VISIBILITY")) And gvIgnoreList.GetRowCellValue(gvIgnoreList.FocusedRowHandle, "USERID") = DVImport.MainModule.strUserId Or DVImport.MainModule.blnIsAdmin = True) Then
+                Windows.Forms.MessageBox.Show("You do not have sufficient privileges to perform the requested operation.", GalbeRio.ModMain.strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Exit Sub
+            End If
             If Windows.Forms.MessageBox.Show("Are sure that you want to remove the email from ignore list?", GalbeRio.ModMain.strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                 ' The row is removed from the database first, then from the grid.
                 DVImport.MainModule.objDB.cmdExecuteNonQuery("DELETE FROM OUTLOOK_IGNORELIST WHERE KEYID=" & gvIgnoreList.GetRowCellValue(gvIgnoreList.FocusedRowHandle, "KEYID"), Nothing, Nothing, Nothing, Nothing)
@@ -79,7 +83,9 @@ Public Class frmIgnoreList
         Try
             ' If the registry key is missing, OpenSubKey returns Nothing. GetValue then throws,
             ' and the list is never filled.
-            DVSBOutlook07.ModMain.struserid = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False).GetValue("SYSLG")
+            Using regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False)
+                DVSBOutlook07.ModMain.struserid = regKey.GetValue("SYSLG")
+            End Using
             FillData(DVSBOutlook07.ModMain.dtIgnoreList)
         Catch ex As Exception
             GalbeRio.ModMain.WriteLog(ex.ToString)
