@@ -35,7 +35,9 @@ Public Class frmNewEmail
         Try
             ' If the registry key is missing, OpenSubKey returns Nothing and this throws; the
             ' catch logs it and the radio group keeps its designer state.
-            struserid = CStr(Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False).GetValue("SYSLG"))
+            Using regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False)
+                struserid = CStr(regKey.GetValue("SYSLG"))
+            End Using
             If IsUserAdmin(struserid) Then
                 rdgVisibility.Enabled = True
             Else
@@ -97,19 +99,23 @@ Public Class frmNewEmail
 
     Private Function VALIDATIONS() As Boolean
         Try
-            ' Text that is only spaces gets past this check.
-            If txtEmail.Text = "" Then
+            ' Checks the address in the form it is stored: trimmed, with one leading "@" dropped.
+            Dim emailText As String = txtEmail.Text.Trim
+            If emailText.StartsWith("@") Then
+                emailText = emailText.Substring(1).Trim
+            End If
+            If emailText = "" Then
                 Return False
             End If
             If _MODE = 0 Then
-                If CInt(objDB.cmdExecuteScalar("select count(*) from outlook_ignorelist where userid='" & MainModule.strUserId.Replace("'", "''") & "' and emailid='" & txtEmail.Text.Trim.Replace("'", "''") & "'", False)) > 0 Then
+                If CInt(objDB.cmdExecuteScalar("select count(*) from outlook_ignorelist where userid='" & MainModule.strUserId.Replace("'", "''") & "' and emailid='" & emailText.Replace("'", "''") & "'", False)) > 0 Then
                     MsgBox("This emailid is already in the ignorelist")
                     Return False
                 End If
             ElseIf _MODE = 1 Then
                 ' In edit mode the entry's own row is excluded, so saving an unchanged address is
                 ' not a duplicate.
-                If CInt(objDB.cmdExecuteScalar("select count(*) from outlook_ignorelist where userid='" & MainModule.strUserId.Replace("'", "''") & "' and emailid='" & txtEmail.Text.Trim.Replace("'", "''") & "' and keyid!=" & _KEYID, False)) > 0 Then
+                If CInt(objDB.cmdExecuteScalar("select count(*) from outlook_ignorelist where userid='" & MainModule.strUserId.Replace("'", "''") & "' and emailid='" & emailText.Replace("'", "''") & "' and keyid!=" & _KEYID, False)) > 0 Then
                     MsgBox("This emailid is already in the ignorelist")
                     Return False
                 End If
