@@ -88,8 +88,9 @@ Public Class frmOption
     End Sub
     Private Sub btnIgnoreList_Click_1(sender As Object, e As EventArgs) Handles btnIgnoreList.Click
         Try
-            Dim frm As New frmIgnoreList
-            frm.ShowDialog()
+            Using frm As New frmIgnoreList
+                frm.ShowDialog()
+            End Using
         Catch ex As Exception
             GalbeRio.WriteLog(ex.ToString)
             If GalbeRio.show_error Then
