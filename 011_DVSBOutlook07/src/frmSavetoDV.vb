@@ -26,10 +26,12 @@ Public Class frmSavetoDV
     End Sub
 
     Private Sub chkDoNotPrompt_CheckedChanged(sender As Object, e As EventArgs) Handles chkDoNotPrompt.CheckedChanged
-        ' Stored as soon as it is checked, whatever button follows; unchecking does not undo
-        ' it.
+        ' Stored as soon as it is checked, whatever button follows; unchecking turns the alert
+        ' back on.
         If chkDoNotPrompt.Checked Then
             DVImport.MainModule.objUserDefaults.SetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.eAlert_OnSaving_Email, False)
+        Else
+            DVImport.MainModule.objUserDefaults.SetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.eAlert_OnSaving_Email, True)
         End If
     End Sub
 
