@@ -202,11 +202,11 @@ Public Class clsDeleteFileFolders
     Private Function CheckOutFileToDeleteFromPhysicalLocation(ByVal strfilefolder As String)
         Try
             Dim strFilename As String
-            strFilename = objdb.cmdExecuteScalar("SELECT FILENAME FROM CONTAINER WHERE FILEID = '" & Replace(strFilename, "'", "''") & "'", False)
+            strFilename = objdb.cmdExecuteScalar("SELECT FILENAME FROM CONTAINER WHERE FILEID = '" & Replace(strfilefolder, "'", "''") & "'", False)
             Dim strPath As String() = GetPath(strfilefolder.ToString, "N").Split(">")
             Dim ioScandir As String = objUserDefaults.GetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.ScanDirectory, Nothing)
-            If IO.File.Exists(ioScandir) Then
-                IO.File.Delete(ioScandir)
+            If Not String.IsNullOrEmpty(ioScandir) AndAlso IO.File.Exists(IO.Path.Combine(ioScandir, strFilename)) Then
+                IO.File.Delete(IO.Path.Combine(ioScandir, strFilename))
             End If
         Catch ex As Exception
             WriteLog(ex.ToString)
@@ -261,8 +261,8 @@ Public Class clsDeleteFileFolders
                         End If
 
                     End If
-                    If blnRestore Then objdb.CommitTran()
                 End If
+                If blnRestore Then objdb.CommitTran()
             Next
             If encmissed Then
                 encmissed = False
