@@ -173,6 +173,7 @@ Partial Public Class frmScanJobs
                 End If
                 ' "-1" marks blank-page skipping as off. Otherwise the threshold goes to the
                 ' folder controls or the scanner controls, depending on SCANFROM.
+                chkskipbankpage_folder.Checked = False
                 If dr1("SKIPBLANKPAGETHRESH") = "-1" Then
                     chkSkipBlnkPg.Checked = False
                 Else
@@ -539,7 +540,7 @@ Partial Public Class frmScanJobs
         Try
 
             If ChkAutoFile.Checked Then
-                If cmbPrefix.SelectedIndex = 1 Then
+                If cmbPrefix.SelectedIndex = 2 Then
                     iflnmcntr = spnAutoIncr.EditValue
                 End If
                 settextpreview()
