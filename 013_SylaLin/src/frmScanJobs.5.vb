@@ -44,8 +44,9 @@ Partial Public Class frmScanJobs
                 End If
             Next
         Catch ex As Exception
-            ' The error is only logged, so the save continues with a partly rebuilt map.
+            ' The error is logged and passed on, so the caller does not save a partly rebuilt map.
             WriteLogError(ModMain.LogLocation.DB, ex)
+            Throw
         End Try
     End Sub
 
