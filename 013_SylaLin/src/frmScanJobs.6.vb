@@ -194,9 +194,9 @@ Partial Public Class frmScanJobs
                         If chkSkipBarcodeSep.Checked = True Then
                             ' Barcode list gets "<TRUE" or "<FALSE" appended for the
                             ' skip-separator flag. setDTBarcode splits this back on "<".
-                            dr("OPTION") = setBarcode(popBarcode.EditValue.ToString) + "<TRUE"
+                            dr("OPTION") = setBarcode(Convert.ToString(popBarcode.EditValue)) + "<TRUE"
                         Else
-                            dr("OPTION") = setBarcode(popBarcode.EditValue.ToString) + "<FALSE"
+                            dr("OPTION") = setBarcode(Convert.ToString(popBarcode.EditValue)) + "<FALSE"
                         End If
                         strFlSepOption = dr("OPTION")
                     ElseIf rdgFlSep.SelectedIndex = 3 Then
@@ -377,7 +377,7 @@ Partial Public Class frmScanJobs
                 Arrayval.Add(strmainBarcodeAssign)   '''barcodeName
                 Arrayval.Add(strmainDataType)   ''barcode datatype
                 Arrayval.Add(strmainRule)   '' rule for barcode
-                If lkpProfileBarcode.EditValue.ToString <> "" Then
+                If Not lkpProfileBarcode.EditValue Is Nothing AndAlso lkpProfileBarcode.EditValue.ToString <> "" Then
                     Arrayval.Add(lkpProfileBarcode.EditValue) 'selected profile
                 Else
                     Arrayval.Add(DBNull.Value) 'selected profile
@@ -416,6 +416,7 @@ Partial Public Class frmScanJobs
             End If
 
             If scanid = "-1" Then
+                objdb.storeProcedureNonQuery("ADDSCANSETTING", ArrScanSettinf, Arrayval)
                 scanid = dr("SCAN_SETTING_ID")
                 dtscanSetting.Rows.Add(dr)
                 Dim drbarcode As DataRow()
@@ -433,7 +434,6 @@ Partial Public Class frmScanJobs
                     map("SCANSETTINGID") = scanid
                     dtscan_barcodemap.AcceptChanges()
                 Next
-                objdb.storeProcedureNonQuery("ADDSCANSETTING", ArrScanSettinf, Arrayval)
                 lkpscanjobs.Visible = True
                 lkpscanjobs.EditValue = scanid
                 txtscanjobs.Visible = False
