@@ -70,9 +70,7 @@ Partial Public Class frmScanJobs
                 scanid = obj.lkpscansettings.EditValue
                 lkpscanjobs.EditValue = scanid
                 txtscanjobs.Text = obj.txtnName.Text
-                ' chkAdvBarcd still shows the job that was loaded before the dialog, not the job
-                ' chosen as the source.
-                If MainModule.blnshowbarcode = True And chkAdvBarcd.Checked = True Then
+                If MainModule.blnshowbarcode = True And dtscanSetting.Select("SCAN_SETTING_ID='" & scanid & "'").Any(Function(r) r.Item("FILE_SEPTR").ToString() = "4") Then
                     Dim ardtbarcodemap() As DataRow = dtscan_barcode.Select("SCAN_SETTING_ID='" & scanid & "'")
                     Dim maxbarcodeid As Integer = dtscan_barcode.AsEnumerable().Select(Function(n) CInt(n("BARCODEID"))).DefaultIfEmpty(0).Max()
                     For Each drw As DataRow In ardtbarcodemap
@@ -182,6 +180,8 @@ Partial Public Class frmScanJobs
                 For Each itm As CheckedListBoxItem In cklstFileTypes.Items
                     If filetype.Contains(itm.Description) Then
                         itm.CheckState = CheckState.Checked
+                    Else
+                        itm.CheckState = CheckState.Unchecked
                     End If
                 Next
                 chkDelSrcFiles.Checked = drw.Item("DELSRCFILE")
@@ -231,6 +231,7 @@ Partial Public Class frmScanJobs
             ' folder controls.
             If drw.Item("SKIPBLANKPAGETHRESH") = "-1" Then
                 chkSkipBlnkPg.Checked = False
+                chkskipbankpage_folder.Checked = False
             Else
                 If drw.Item("SCANFROM").ToString() = "FOLDER" Then
                     chkskipbankpage_folder.Checked = True
@@ -488,6 +489,8 @@ Partial Public Class frmScanJobs
                 btneditjob.Enabled = True
                 If (strUserId = strownerScan_Setting Or DVImport.MainModule.blnIsAdmin) Then
                     btndeljob.Enabled = True
+                Else
+                    btndeljob.Enabled = False
                 End If
 
             Else
