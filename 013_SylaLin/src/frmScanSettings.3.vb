@@ -220,9 +220,9 @@ Partial Public Class frmScanSettings
             If scanid = "-1" Then
                 ' scanid takes the new ID here, so the next save of this profile goes through the
                 ' update branch.
+                objdb.storeProcedureNonQuery("ADDSCANSETTING", arrSaveFieldNames, arrSaveFieldValues)
                 scanid = dtrSaveScanSettings("SCAN_SETTING_ID")
                 dtscanSetting.Rows.Add(dtrSaveScanSettings)
-                objdb.storeProcedureNonQuery("ADDSCANSETTING", arrSaveFieldNames, arrSaveFieldValues)
                 lkpscansettings.Visible = True
                 lkpscansettings.EditValue = scanid
                 txtScanSetting.Visible = False
@@ -231,10 +231,10 @@ Partial Public Class frmScanSettings
 
                 ' Replace the cached row. It is found by key (column 0, SCAN_SETTING_ID), removed
                 ' and committed, and then the new row with the same key can be added.
+                objdb.storeProcedureNonQuery("UPDATESCANSETTING", arrSaveFieldNames, arrSaveFieldValues)
                 dtscanSetting.Rows.Remove(dtscanSetting.Rows.Find(dtrSaveScanSettings(0)))
                 dtscanSetting.AcceptChanges()
                 dtscanSetting.Rows.Add(dtrSaveScanSettings)
-                objdb.storeProcedureNonQuery("UPDATESCANSETTING", arrSaveFieldNames, arrSaveFieldValues)
                 ' The old row object was removed, so drLkpup is pointed at the replacement.
                 drLkpup = dtscanSetting.Rows.Find(dtrSaveScanSettings(0))
 
