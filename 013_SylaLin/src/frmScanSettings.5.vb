@@ -60,7 +60,7 @@ Partial Public Class frmScanSettings
                     chkduplex.Checked = False
                 End If
 
-                If readrow("DEF_FILE_NAME") <> "-1" Then
+                If readrow("DEF_FILE_NAME") <> "-1" AndAlso readrow("DEF_FILE_NAME") <> "0" Then
                     ChkAutoFile.Checked = True
 
                     ' DEF_FILE_NAME holds prefix index, text, suffix index and date format index
@@ -90,6 +90,10 @@ Partial Public Class frmScanSettings
                     End If
 
                     strDefFileNm = readrow("DEF_FILE_NAME")
+                ElseIf readrow("DEF_FILE_NAME") = "0" Then
+                    ChkAutoFile.Checked = True
+                    strDefFileNm = ""
+                    txtFlNmPreview.Text = "Document-1, Document-2, Document-3 ..."
                 Else
                     ' With automatic naming off, the naming controls are disabled and cleared so
                     ' no old rule stays visible.
@@ -122,7 +126,11 @@ Partial Public Class frmScanSettings
                 If readrow("FILE_NAME_COUNTER") <> -1 Then
                     iflnmcntr = CInt(readrow("FILE_NAME_COUNTER"))
                     spnAutoIncr.EditValue = iflnmcntr
-                    settextpreview()
+                    If readrow("DEF_FILE_NAME") = "0" Then
+                        txtFlNmPreview.Text = "Document-1, Document-2, Document-3 ..."
+                    Else
+                        settextpreview()
+                    End If
                 Else
                     ' Without a stored counter, numbering starts at 1.
                     iflnmcntr = 1
@@ -225,6 +233,8 @@ Partial Public Class frmScanSettings
                     ' the profile is locked.
                     If strUserId = strownerScan_Setting Or blnIsAdmin = True Then
                         btnDelete.Enabled = True
+                    Else
+                        btnDelete.Enabled = False
                     End If
                 Else
                     btnEdit.Enabled = False
@@ -344,7 +354,11 @@ Partial Public Class frmScanSettings
             If drw("FILE_NAME_COUNTER") <> -1 Then
                 iflnmcntr = CInt(drw("FILE_NAME_COUNTER"))
                 spnAutoIncr.EditValue = iflnmcntr
-                settextpreview()
+                If drw("DEF_FILE_NAME") = strDefFileVal Then
+                    txtFlNmPreview.Text = "Document-1, Document-2, Document-3 ..."
+                Else
+                    settextpreview()
+                End If
             Else
                 iflnmcntr = 1
             End If
@@ -413,6 +427,7 @@ Partial Public Class frmScanSettings
             Else
                 chkfilesep.Checked = False
                 intFlSepr = -1
+                rdgFlSep.SelectedIndex = -1
                 strFlSepOption = ""
             End If
 
@@ -447,6 +462,8 @@ Partial Public Class frmScanSettings
                 btnEdit.Enabled = True
                 If strUserId = strownerScan_Setting Or blnIsAdmin = True Then
                     btnDelete.Enabled = True
+                Else
+                    btnDelete.Enabled = False
                 End If
             Else
                 btnEdit.Enabled = False
