@@ -46,6 +46,7 @@ Public Class frmScanner
     Private Sub tbtnSelectJob_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnSelectJob.ItemClick
         Dim objfrmScanJobs As New frmScanJobs
         objfrmScanJobs.ShowDialog()
+        objfrmScanJobs.Dispose()
     End Sub
     Private Sub btnOtherOptions_Click(sender As System.Object, e As System.EventArgs) Handles btnOtherOptions.Click
     End Sub
@@ -59,12 +60,13 @@ Public Class frmScanner
             ' form.
             manager.RegisterKEY("YOUR-GDPICTURE-LICENSE-KEY")
             oGdPictureImaging.SetLicenseNumber("YOUR-GDPICTURE-LICENSE-KEY")
-            ' OpenSubKey returns Nothing when this key is absent. SetValue then throws, and the
-            ' mouse-wheel preference below is skipped because it shares this Try.
-            Dim registerKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", True)
-            ' Reading Me.Handle forces the window handle to be created. SetValue stores the IntPtr
-            ' as its decimal text.
-            registerKey.SetValue("SylaLinHandle", Me.Handle)
+            ' OpenSubKey returns Nothing when this key is absent. The handle is then not stored,
+            ' and the mouse-wheel preference below is still applied.
+            Using registerKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", True)
+                ' Reading Me.Handle forces the window handle to be created. SetValue stores the IntPtr
+                ' as its decimal text.
+                If registerKey IsNot Nothing Then registerKey.SetValue("SylaLinHandle", Me.Handle)
+            End Using
             GdViewer1.MouseWheelMode = CType(objUserDefaults.GetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty._SetScrollWheelPreference, Nothing), GdPicture10.ViewerMouseWheelMode)
 
         Catch ex As Exception
