@@ -140,6 +140,7 @@ Partial Public Class frmgdpict_scanner
         Dim strformat As String
         Dim scanresults As Integer
         Try
+            strformat = cmbFileFormat.SelectedIndex.ToString()
             If oGdPictureImaging.TwainOpenSource(Me.Handle, strDefaultScanner) = True Then
                 If chkScanUI.Checked Then
                     oGdPictureImaging.TwainSetHideUI(False)
@@ -163,10 +164,15 @@ Partial Public Class frmgdpict_scanner
                 ' With the scanner's own UI shown, the driver's dialog decides resolution and the
                 ' other settings. Only auto size is forced here.
                 If Not chkScanUI.Checked Then
+                    setBrit_cont_thresh()
+                    setpapersize()
                     setresolution()
+                    setscanmode()
                 Else
                     oGdPictureImaging.TwainSetAutoSize(True)
                 End If
+                oGdPictureImaging.TwainSetAutomaticDeskew(chkAutoDeskew.Checked)
+                oGdPictureImaging.TwainEnableDuplex(chkDplx.Checked)
 
 
                 Do
@@ -326,6 +332,7 @@ Partial Public Class frmgdpict_scanner
                         Else
                             scanresults = 3
                         End If
+                        frmdsscan.Dispose()
                         If scanresults <> 3 Then
                             blnresponse = True
                             If scanresults = 2 Then
@@ -334,9 +341,9 @@ Partial Public Class frmgdpict_scanner
                                 ireverse = 0
                             End If
                             ' The source was closed above, so every setting must be applied again
-                            ' after reopening. Brightness, paper size, scan mode, multi-transfer,
-                            ' feeder selection, deskew and duplex are set only here. The first
-                            ' opening at the top sets only UI, indicators, feed and resolution.
+                            ' after reopening. Multi-transfer and feeder selection are set only
+                            ' here. The first opening at the top sets UI, indicators, feed,
+                            ' resolution, brightness, paper size, scan mode, deskew and duplex.
                             If oGdPictureImaging.TwainOpenSource(Me.Handle, strDefaultScanner) = True Then
                                 If Not chkScanUI.Checked Then
                                     setBrit_cont_thresh()
@@ -395,8 +402,9 @@ Partial Public Class frmgdpict_scanner
                     End If
                 Loop While blnresponse
 
-                ' Only the reverse-side state is reset. ipagecnt is kept, so a later scan on this
-                ' form continues the page and file numbering.
+                ' Only the reverse-side state is reset. Reverse pages are folded into ipagecnt
+                ' first, so a later scan on this form continues the page and file numbering.
+                ipagecnt = ipagecnt + iRvrsPgCnt
                 ireverse = 0
                 iRvrsPgCnt = 0
 
