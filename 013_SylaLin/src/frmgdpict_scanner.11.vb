@@ -36,6 +36,7 @@ Partial Public Class frmgdpict_scanner
             End If
             Dim dtf As DataTable = PropProfSim.dsFl_Prof.Tables("FILEDETAILS")
             Dim dtp As DataTable = PropProfSim.dsFl_Prof.Tables("PROPERTIES")
+            If arrdocid Is Nothing Then arrdocid = New ArrayList
             ' Only rows whose DOCID is in arrdocid are checked, so unselected documents never
             ' block saving.
             For Each dr In dtf.Rows
