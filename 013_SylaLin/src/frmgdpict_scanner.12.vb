@@ -77,18 +77,18 @@ Partial Public Class frmgdpict_scanner
                 ext = System.IO.Path.GetExtension(strfladrs).ToUpper(Cl_En)
             End If
 
+            ' Pages are ordered by ORDERID so each merged file keeps the scan order.
+            pages_porder = From ro In dsscan.Tables("CHILD")
+                           Select ro
+                           Order By ro("ORDERID")
+
+            docs_master = dsscan.Tables("MASTER").AsEnumerable()
+
             If sender Is btnSimImport Then
                 If tbtnPageView.Checked Then
                     tbtnPageView.Checked = False
                     tbtnThumbnail.Checked = True
                 End If
-
-                ' Pages are ordered by ORDERID so each merged file keeps the scan order.
-                pages_porder = From ro In dsscan.Tables("CHILD")
-                               Select ro
-                               Order By ro("ORDERID")
-
-                docs_master = dsscan.Tables("MASTER").AsEnumerable()
 
                 ' The distinct DOCIDs are only passed to ChkParameters, and only for new files,
                 ' not when appending.
@@ -158,20 +158,27 @@ Partial Public Class frmgdpict_scanner
                 For i1 As Integer = 0 To cnttiff - 1
                     finarrymerge(i1) = CStr(arrymerge.Item(i1))
                 Next
+                Dim tiffpath As String = strScanFolderName & mname & ".TIFF"
+                If ext.ToUpper(Cl_En) <> ".PDF" Then
+                    tiffpath = strScanFolderName & mname
+                End If
                 If ext.ToUpper(Cl_En) = ".TIF" Or ext.ToUpper(Cl_En) = ".TIFF" Or ext.ToUpper(Cl_En) = ".PDF" Then
-                    ' The merged TIFF is named from mname plus ".TIFF", for example
-                    ' strScanFolderName & "Invoice.PDF.TIFF".
-                    oGdPictureImaging.TiffMergeFiles(finarrymerge, strScanFolderName & mname & ".TIFF", tifCompression)
+                    ' For PDF the merged TIFF is named from mname plus ".TIFF", for example
+                    ' strScanFolderName & "Invoice.PDF.TIFF"; for TIF and TIFF it is mname itself.
+                    oGdPictureImaging.TiffMergeFiles(finarrymerge, tiffpath, tifCompression)
                 End If
                 Thread.Sleep(1000)
 
                 Dim gDoc As Integer
                 oGdPictureImaging.TiffOpenMultiPageForWrite(False)
-                gDoc = oGdPictureImaging.CreateGdPictureImageFromFile(strScanFolderName & mname & ".TIFF")
+                gDoc = oGdPictureImaging.CreateGdPictureImageFromFile(tiffpath)
                 If ext.ToUpper(Cl_En) = ".PDF" Then
                     ' The PDF is written at strScanFolderName & mname, next to the merged TIFF it
                     ' is built from.
                     oGdPictureImaging.PdfCreateFromMultipageTIFF(gDoc, strScanFolderName & mname, False, "", "", "", "", "Melranex")
+                End If
+                If gDoc <> 0 Then
+                    oGdPictureImaging.ReleaseGdPictureImage(gDoc)
                 End If
             Next
 
@@ -203,7 +210,7 @@ Partial Public Class frmgdpict_scanner
         Dim retStr As String = ""
         Try
             'Open key
-            Dim key As RegistryKey = Registry.CurrentUser.OpenSubKey(keyStr)
+            Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(keyStr)
             Select Case key.GetValueKind(valName)
 
 
@@ -222,6 +229,7 @@ Partial Public Class frmgdpict_scanner
                     Exit Select
 
             End Select
+            End Using
 
         Catch
             ' This also covers OpenSubKey returning Nothing when the key does not exist.
