@@ -236,7 +236,7 @@ Partial Public Class frmgdpict_scanner
                     drfile("FLAGID") = drw("FLAGID")
                     drfile("NOTES") = drw("DOCNOTES")
                     drfile("WFID") = drw("WFID")
-                    If Not drw("DYNPATH") Is System.DBNull.Value And drw("DYNPATH") <> "" Then
+                    If Not drw("DYNPATH") Is System.DBNull.Value AndAlso drw("DYNPATH") <> "" Then
                         Dim arrParameters As New ArrayList
                         Dim arrParaValues As New ArrayList
                         Dim arrParaDirection As New ArrayList
@@ -363,18 +363,19 @@ Partial Public Class frmgdpict_scanner
             If path.ToUpper(Cl_En).EndsWith("PDF") Then
                 Dim pdfxdoc As PDFXEdit.IPXC_Document = m_pxcInst.OpenDocumentFromFile(path, Nothing, Nothing, 0, 0)
 
+                Try
+                    ' The page count is written through ByRef before the page is fetched, so the
+                    ' caller still gets it if the thumbnail step fails.
+                    intPageCount = pdfxdoc.Pages.Count
+                    Dim pdfxPage As PDFXEdit.IPXC_Page = pdfxdoc.Pages.Item(CInt(CurrentPage))
+                    ixcInst = m_Inst.GetExtension("IXC")
 
-                ' The page count is written through ByRef before the page is fetched, so the
-                ' caller still gets it if the thumbnail step fails.
-                intPageCount = pdfxdoc.Pages.Count
-                Dim pdfxPage As PDFXEdit.IPXC_Page = pdfxdoc.Pages.Item(CInt(CurrentPage))
-                ixcInst = m_Inst.GetExtension("IXC")
-
-                result = CreateThumbnail_PDFX(pdfxPage, WT, HT, 30, path)
-
-                ' The page belongs to this document, so it is closed only after the thumbnail is
-                ' made.
-                pdfxdoc.Close(0)
+                    result = CreateThumbnail_PDFX(pdfxPage, WT, HT, 30, path)
+                Finally
+                    ' The page belongs to this document, so it is closed only after the thumbnail is
+                    ' made.
+                    pdfxdoc.Close(0)
+                End Try
                 m_Inst.ClearHistory(False)
             ElseIf Imgext.Contains(IO.Path.GetExtension(path).ToUpper.ToString()) Then
                 ixcInst = m_Inst.GetExtension("IXC")
