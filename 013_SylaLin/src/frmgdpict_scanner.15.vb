@@ -40,6 +40,7 @@ Partial Public Class frmgdpict_scanner
                 If Main_image_id <> Nothing Then
                     oGdPictureImaging.ReleaseGdPictureImage(Main_image_id)
                     GdViewer1.CloseDocument()
+                    Main_image_id = 0
                 End If
                 SetBlns()
                 ttbarzoomth.Visibility = DevExpress.XtraBars.BarItemVisibility.Always
