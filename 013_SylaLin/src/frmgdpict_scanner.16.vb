@@ -309,7 +309,10 @@ Partial Public Class frmgdpict_scanner
                         dtChanges.AcceptChanges()
 
                         Dim pageIDForRotate As Integer = oGdPictureImaging.CreateGdPictureImageFromFile(strFileName)
-                        If pageIDForRotate = 0 Then Exit Sub
+                        If pageIDForRotate = 0 Then
+                            dtChanges.Rows.Remove(dr)
+                            Exit While
+                        End If
 
                         oGdPictureImaging.Rotate(pageIDForRotate, RotateFlipType.Rotate270FlipNone)
                         Dim strrefsuffix As String
@@ -409,7 +412,7 @@ Partial Public Class frmgdpict_scanner
                 wid = actual_ar * wd
             End If
 
-            aspectratio = New Size(wd, ht)
+            aspectratio = New Size(wid, hei)
         Catch ex As Exception
             WriteLogError(0, ex)
         End Try
@@ -533,11 +536,14 @@ Partial Public Class frmgdpict_scanner
                         dtChanges.Rows.Add(dr)
 
 
-                        ' A zero handle means the file could not be loaded, and the method returns
-                        ' at that point.
+                        ' A zero handle means the file could not be loaded; its row is dropped and
+                        ' the pages already rotated are kept.
                         Dim pageIDForRotate As Integer = oGdPictureImaging.CreateGdPictureImageFromFile(strFileName)
 
-                        If pageIDForRotate = 0 Then Exit Sub
+                        If pageIDForRotate = 0 Then
+                            dtChanges.Rows.Remove(dr)
+                            Exit While
+                        End If
 
                         oGdPictureImaging.Rotate(pageIDForRotate, RotateFlipType.Rotate90FlipNone)
                         Dim strrefsuffix As String
