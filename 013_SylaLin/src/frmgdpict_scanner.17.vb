@@ -193,6 +193,7 @@ Partial Public Class frmgdpict_scanner
 
                                 ' Ascending order plus Exit For picks the smallest ORDERID above
                                 ' qOrderid, which is the page that follows the insertion point.
+                                d_orderid = qOrderid + 1
                                 For Each dr As DataRow In From N In emm Where N!ORDERID > qOrderid Order By N!ORDERID Select N
                                     d_orderid = dr!ORDERID
                                     Exit For
@@ -522,6 +523,8 @@ Partial Public Class frmgdpict_scanner
                             drow("ACTION NAME") = My.Resources.Scanner_dtchanges_act_rescanreplace
                             dtChanges.Rows.Add(drow)
                             SerialiseDataset()
+                        Else
+                            oGdPictureImaging.ReleaseGdPictureImage(m_imageid)
                         End If
 
                         If oGdPictureImaging.TwainGetState > 5 Then
