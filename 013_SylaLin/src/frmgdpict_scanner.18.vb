@@ -103,17 +103,19 @@ Partial Public Class frmgdpict_scanner
                             Dim test As EnumerableRowCollection = dsscan.Tables("CHILD").AsEnumerable()
                             Dim ldouble As Double
                             Dim ldocid As Integer = pagedet.DocId
-                            Dim lorderid As Double = pagedet.OrderId
+                            ' Each later page of the session goes after the page inserted before it.
+                            Dim lorderid As Double = If(insertrow Is Nothing, pagedet.OrderId, CDbl(insertrow("ORDERID")))
                             ' The new page id is one above the highest id in the viewer. It is
                             ' also the folder name for the page's file.
                             Dim initpgid As Integer = sylaLin.GetMaxPageId + 1
-                            ' Rows are sorted descending and the loop stops at the first one, so
-                            ' ldouble takes the highest ORDERID above the selected page. If no row
-                            ' lies above it, ldouble stays 0.
+                            ' Rows of the same document are sorted ascending and the loop stops at
+                            ' the first one, so ldouble takes the next ORDERID above the selected
+                            ' page. If no row lies above it, ldouble is the selected ORDERID plus 1.
                             Dim query As EnumerableRowCollection = (From N In test
-                                         Where N("ORDERID") > lorderid
-                                         Order By N("ORDERID") Descending
+                                         Where N("DOCID") = ldocid AndAlso N("ORDERID") > lorderid
+                                         Order By N("ORDERID") Ascending
                                          Select N)
+                            ldouble = lorderid + 1
                             For Each row As DataRow In query
                                 ldouble = CDbl(row("ORDERID"))
                                 Exit For
@@ -234,7 +236,7 @@ Partial Public Class frmgdpict_scanner
                             Dim pageids1 As New ArrayList()
                             pageids1.Add(initpgid)
 
-                            sylaLin.AddPage(sylaLin.GetDocument(ldocid), initpgid, ldocid, dcdet.OrderId, strfilename)
+                            sylaLin.AddPage(sylaLin.GetDocument(ldocid), initpgid, ldocid, lorderid, strfilename)
                             initpageid = initpageid + 1
                             oGdPictureImaging.ReleaseGdPictureImage(m_imageid)
                             initpageid = initpageid + 1
@@ -276,6 +278,7 @@ Partial Public Class frmgdpict_scanner
                             Else
                                 iscanningdone = 3
                             End If
+                            dlogscan.Dispose()
                             If Not iscanningdone = 3 Then
 
                                 blnresponse = True
