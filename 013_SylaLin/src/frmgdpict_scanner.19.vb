@@ -332,6 +332,7 @@ Partial Public Class frmgdpict_scanner
                             ' A split is refused while the current document has no saved pages, so
                             ' no empty document is created between two separators.
                             If ipagecount <> 0 AndAlso blnPageneeded = True Then
+                                ipagecount = 0
                                 If blncustomname = False Then
                                     If blnmrufilename = False Then
                                         strDocName = setdefaultFileName()
@@ -877,7 +878,7 @@ Partial Public Class frmgdpict_scanner
                             ' Separator candidates are the field 0 barcodes whose type also
                             ' appears in field 3. They are ordered top to bottom, then left to
                             ' right, so element 0 is the topmost, leftmost one.
-                            Dim sortedPatchCode = brcdlistPtchCd.Where(Function(n) rlPtchcd.Contains(n.barcodesymb1D)).Union(brcdlistPtchCd.Where(Function(n) rlPtchcd.Contains(n.barcodesymbQR))).Union(brcdlistPtchCd.Where(Function(n) rlPtchcd.Contains(n.barcodesybPDF417))).Union(brcdlistPtchCd.Where(Function(n) rlPtchcd.Contains(n.barcodesymbDM))).OrderBy(Function(n) n.Y).ThenBy(Function(n) n.X)
+                            Dim sortedPatchCode = brcdlistPtchCd.Where(Function(n) rlPtchcd.Contains(n.barcodesymb1D)).Union(brcdlistPtchCd.Where(Function(n) n.barcodesymbQR = 1 AndAlso rlPtchcd.Contains("QR Code"))).Union(brcdlistPtchCd.Where(Function(n) n.barcodesybPDF417 = 1 AndAlso rlPtchcd.Contains("PDF417"))).Union(brcdlistPtchCd.Where(Function(n) n.barcodesymbDM = 1 AndAlso rlPtchcd.Contains("Data Matrix"))).OrderBy(Function(n) n.Y).ThenBy(Function(n) n.X)
 
                             If sortedPatchCode.Count > 0 Then
                                 ' Field 1 turns on change-driven splitting. The first value seen
@@ -967,7 +968,7 @@ Partial Public Class frmgdpict_scanner
                             ' Property values come from the separator-field barcodes, read in the
                             ' same top-to-bottom, left-to-right order.
                             If ptchcdlistPtchCd.Count > 0 Then
-                                Dim sortedPtchcd = ptchcdlistPtchCd.Where(Function(n) rlPtchcd.Contains(n.barcodesymb1D)).Union(ptchcdlistPtchCd.Where(Function(n) rlPtchcd.Contains(n.barcodesymbQR))).Union(ptchcdlistPtchCd.Where(Function(n) rlPtchcd.Contains(n.barcodesybPDF417))).Union(ptchcdlistPtchCd.Where(Function(n) rlPtchcd.Contains(n.barcodesymbDM))).OrderBy(Function(n) n.Y).ThenBy(Function(n) n.X)
+                                Dim sortedPtchcd = ptchcdlistPtchCd.Where(Function(n) rlPtchcd.Contains(n.barcodesymb1D)).Union(ptchcdlistPtchCd.Where(Function(n) n.barcodesymbQR = 1 AndAlso rlPtchcd.Contains("QR Code"))).Union(ptchcdlistPtchCd.Where(Function(n) n.barcodesybPDF417 = 1 AndAlso rlPtchcd.Contains("PDF417"))).Union(ptchcdlistPtchCd.Where(Function(n) n.barcodesymbDM = 1 AndAlso rlPtchcd.Contains("Data Matrix"))).OrderBy(Function(n) n.Y).ThenBy(Function(n) n.X)
 
                                 If sortedPtchcd.Count > 0 Then
                                     For i As Integer = 0 To sortedPtchcd.Count - 1
@@ -1166,7 +1167,7 @@ Partial Public Class frmgdpict_scanner
                                                 Next
                                                 PropProfSim.dsFl_Prof.Tables("PROPERTIES").AcceptChanges()
                                             End If
-                                            PropProfSim.setFiledetailsprofiledata(iDocucnt.ToString, strDocName, strprt, section, GalbeRio.ModMain.RemoveUnreadablechrs(txtSimDesc.Text.Trim), "", OCRProf.OFF, strNotes, -1, "", ".pdf", False, False, True)
+                                            PropProfSim.setFiledetailsprofiledata(iDocucnt.ToString, strDocName, strprt, section, GalbeRio.ModMain.RemoveUnreadablechrs(txtSimDesc.Text.Trim), "", OCRProf.OFF, strNotes, -1, "", associt, False, False, True)
                                         Else
                                             Dim propRows = From n In PropProfSim.dsFl_Prof.Tables("PROPERTIES") Where n("DOCID") = iDocucnt.ToString
                                                 Select n
@@ -1177,7 +1178,7 @@ Partial Public Class frmgdpict_scanner
                                                 Next
                                                 PropProfSim.dsFl_Prof.Tables("PROPERTIES").AcceptChanges()
                                             End If
-                                            PropProfSim.setFiledetailsprofiledata(iDocucnt.ToString, strDocName, strprt, "", strDesciption, "", OCRProf.OFF, strNotes, -1, "", ".pdf", False, False, True)
+                                            PropProfSim.setFiledetailsprofiledata(iDocucnt.ToString, strDocName, strprt, "", strDesciption, "", OCRProf.OFF, strNotes, -1, "", associt, False, False, True)
                                         End If
                                         Dim rwprnt As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt.ToString & "'")
                                         Dim rwprntObj As DataRow() = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt.ToString & "'")
@@ -1342,6 +1343,7 @@ Partial Public Class frmgdpict_scanner
                         Else
                             responce = 3
                         End If
+                        dlgscan.Dispose()
                         If responce = 3 Then
                             blnresponse = False
                             Exit Do
