@@ -46,7 +46,7 @@ Partial Public Class frmgdpict_scanner
                             fr = New DVImport.frmDownloadOCR("ARABIC")
                             ' Only DialogResult.OK counts as success. Cancel, closing the window
                             ' or any other result takes the failure path below.
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ' The dictionary key is the same string as the Case label, so the
                                 ' label, the key and the download argument must change together.
                                 ' If this lookup throws, the Catch logs it and False is returned
@@ -88,7 +88,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("BULGARIAN")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("BULGARIAN")
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -109,7 +109,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("CATALAN")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("CATALAN")
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -130,7 +130,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("CZECH")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("CZECH")
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -154,7 +154,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("CHINESE-SIMPLIFIED")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("CHINESE-SIMPLIFIED")
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -177,7 +177,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("CHINESE-TRADITIONAL")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("CHINESE-TRADITIONAL")
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -198,7 +198,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("CROATIAN")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("CROATIAN")
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -222,7 +222,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("DANISH")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("DANISH")
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -245,7 +245,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("DANISH-FRAKTUR")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("DANISH-FRAKTUR")
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -266,7 +266,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("DUTCH")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("DUTCH")
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -290,7 +290,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("ENGLISH")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("ENGLISH").ToString
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -313,7 +313,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("FRAKTUR")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("FRAKTUR").ToString
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -334,7 +334,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("FRENCH")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("FRENCH").ToString
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -355,7 +355,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("GERMAN")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("GERMAN").ToString
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -376,7 +376,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("GREEK")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("GREEK")
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -399,7 +399,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("FINNISH")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("FINNISH")
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -420,7 +420,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("HEBREW")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("HEBREW")
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -441,7 +441,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("HINDI")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("HINDI")
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -462,7 +462,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("HUNGARIAN")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("HUNGARIAN")
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -483,7 +483,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("INDONESIAN")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("INDONESIAN")
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -504,7 +504,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("ITALIAN")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("ITALIAN").ToString
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -525,7 +525,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("JAPANESE")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("JAPANESE")
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -546,7 +546,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("KOREAN")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("KOREAN").ToString
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -567,7 +567,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("LATVIAN")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("LATVIAN").ToString
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -588,7 +588,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("LITHUANIAN")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("LITHUANIAN").ToString
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -609,7 +609,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("NORWEGIAN")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("NORWEGIAN").ToString
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -630,7 +630,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("POLISH")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("POLISH").ToString
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -651,7 +651,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("PORTUGUESE")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("PORTUGUESE").ToString
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -673,7 +673,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("ROMANIAN")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("ROMANIAN")
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -694,7 +694,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("RUSSIAN")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("RUSSIAN")
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -717,7 +717,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("SLOVAK")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("SLOVAK")
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -740,7 +740,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("SLOVAK-FRAKTUR")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("SLOVAK-FRAKTUR").ToString
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -761,7 +761,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("SLOVENIAN")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("SLOVENIAN").ToString
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -782,7 +782,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("SPANISH")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("SPANISH").ToString
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -803,7 +803,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("SERBIAN")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("SERBIAN").ToString
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -824,7 +824,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("SWEDISH")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("SWEDISH").ToString
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -845,7 +845,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("TAGALOG")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("TAGALOG").ToString
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -866,7 +866,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("THAI")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("THAI").ToString
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -889,7 +889,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("TURKISH")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("TURKISH").ToString
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -913,7 +913,7 @@ Partial Public Class frmgdpict_scanner
                         If XtraMessageBox.Show(Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim fr As DVImport.frmDownloadOCR
                             fr = New DVImport.frmDownloadOCR("UKRANIAN")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("UKRANIAN").ToString
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -938,7 +938,7 @@ Partial Public Class frmgdpict_scanner
                             ' branch that does not pass the upper-case label. The dictionary
                             ' lookup below still uses "VIETNAMESE".
                             fr = New DVImport.frmDownloadOCR("Vietnamese")
-                            If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(fr) = Windows.Forms.DialogResult.OK Then
                                 ocrLang = DVImport.Tesseract_Dict.Item("VIETNAMESE").ToString
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -962,6 +962,14 @@ Partial Public Class frmgdpict_scanner
             ' the user. A value already stored in ocrLang before the throw is kept, and the menu
             ' buttons are left as they were at that point.
             WriteLogError(LogLocation.File, ex)
+        End Try
+    End Function
+
+    Private Function ShowDownloadDialog(ByVal fr As DVImport.frmDownloadOCR) As Windows.Forms.DialogResult
+        Try
+            Return fr.ShowDialog()
+        Finally
+            fr.Dispose()
         End Try
     End Function
 
