@@ -70,9 +70,9 @@ Partial Public Class frmgdpict_scanner
 
             sylaLin.UpdateImage(arr)
             GdViewer1.ClearRect()
-            ' After the loop, strCurrentfilename holds the last CHILD row's file. That page is
-            ' reloaded and shown, and only the first matching row is used.
-            Dim dr4 As IEnumerable(Of Data.DataRow) = (From dr1 As DataRow In dsscan.Tables("CHILD") Select dr1 Where dr1("Filename") = strCurrentfilename)
+            ' The page that was shown before the loop is reloaded and shown, and only the first
+            ' matching row is used.
+            Dim dr4 As IEnumerable(Of Data.DataRow) = (From dr1 As DataRow In dsscan.Tables("CHILD") Select dr1 Where dr1("PAGEID") = BasePageID)
             If dr4.Count > 0 Then
                 oGdPictureImaging.ReleaseGdPictureImage(Main_image_id)
                 For Each objcrow As DataRow In dr4
