@@ -306,7 +306,9 @@ Partial Public Class frmgdpict_scanner
                     End If
                 End If
             Next
+            SubStrIdx = 0
         Catch ex As Exception
+            SubStrIdx = 0
             WriteLogError(LogLocation.Client, ex)
         End Try
     End Function
