@@ -110,15 +110,16 @@ Partial Public Class frmgdpict_scanner
 
     Private Sub tbtnSettingsEdgeFillup_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnSettingsEdgeFillup.ItemClick
         Try
-            Dim frmedgefill As New frmEdgeFillup(Edge_fillupTop, Edge_fillupBottom, Edge_fillupLeft, Edge_fillupRight, Edge_fillupColor)
-            ' Settings change only on OK; Cancel keeps the earlier edge sizes and colour.
-            If frmedgefill.ShowDialog = DialogResult.OK Then
-                Edge_fillupBottom = frmedgefill.tbtnBottom.EditValue
-                Edge_fillupLeft = frmedgefill.tbtnLeft.EditValue
-                Edge_fillupRight = frmedgefill.tbtnRight.EditValue
-                Edge_fillupTop = frmedgefill.tbtnTop.EditValue
-                Edge_fillupColor = frmedgefill.tbtnColor.EditValue
-            End If
+            Using frmedgefill As New frmEdgeFillup(Edge_fillupTop, Edge_fillupBottom, Edge_fillupLeft, Edge_fillupRight, Edge_fillupColor)
+                ' Settings change only on OK; Cancel keeps the earlier edge sizes and colour.
+                If frmedgefill.ShowDialog = DialogResult.OK Then
+                    Edge_fillupBottom = frmedgefill.tbtnBottom.EditValue
+                    Edge_fillupLeft = frmedgefill.tbtnLeft.EditValue
+                    Edge_fillupRight = frmedgefill.tbtnRight.EditValue
+                    Edge_fillupTop = frmedgefill.tbtnTop.EditValue
+                    Edge_fillupColor = frmedgefill.tbtnColor.EditValue
+                End If
+            End Using
         Catch ex As Exception
             WriteLogError(LogLocation.Errorlog, ex)
         End Try
