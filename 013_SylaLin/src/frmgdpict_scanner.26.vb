@@ -85,10 +85,11 @@ Partial Public Class frmgdpict_scanner
 
     Private Sub tbtnScanSettings_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnScanSettings.ItemClick
         Try
-            Dim objSimScanSetting As New frmScanJobs
+            Dim objSimScanSetting As frmScanJobs
             Dim sSimScanSettingId As String = scansettingid
             objSimScanSetting = New frmScanJobs(sSimScanSettingId, dsScan_Setting, dtADR, DVImport.MainModule.blnIsAdmin, DVImport.MainModule.strUserId, MainModule.objdb)
             objSimScanSetting.ShowDialog()
+            objSimScanSetting.Dispose()
             ' Jobs are reloaded after the dialog closes so edits made in it are seen below.
             FillScanJobs()
             ' Looks up the user's default scan setting by its id.
@@ -251,6 +252,7 @@ Partial Public Class frmgdpict_scanner
                     ' block.
                     If blnupdating = False Then
                         blnupdating = True
+                        Try
 
                         SETLOCKED_FILENAMEDESCNOTE()
                         Dim strfoldid As String
@@ -291,7 +293,9 @@ Partial Public Class frmgdpict_scanner
                         drcoll(0)("DOCNAME") = dr(0)("NAME").ToString()
 
                         sylaLin.UpdateDocumentName(drcoll(0)("DOCID"), drcoll(0)("DOCNAME"))
-                        blnupdating = False
+                        Finally
+                            blnupdating = False
+                        End Try
                         'Update filename,desc,notes to UI and dsscan + focused incr end
 
                     End If
@@ -339,7 +343,7 @@ Partial Public Class frmgdpict_scanner
                         Dim dr2 = From dr1_1 In dr1
                                   Select dr1_1("NAME")
 
-                        Dim filename As String
+                        Dim filename As String = Nothing
                         Dim strname As String
 
                         ' Only the first FILEDETAILS name is used; with no row filename stays
@@ -401,7 +405,7 @@ Partial Public Class frmgdpict_scanner
 
                         Dim dr2 = From dr1_1 In dr1
                                   Select dr1_1("NAME")
-                        Dim filename As String
+                        Dim filename As String = Nothing
                         For Each r As String In dr2
                             filename = r
                             Exit For
@@ -445,8 +449,8 @@ Partial Public Class frmgdpict_scanner
     End Sub
 
     ''' <summary>
-    ''' Returns the highest resolution of any image in the PDF, at least 100, or 0 if the file
-    ''' cannot be read.
+    ''' Returns the highest resolution of any image on the given page of the PDF, at least 100, or 0
+    ''' if the file cannot be read.
     ''' </summary>
     Function GetFileDPI(ByVal path As String, ByVal page As Int16) As Integer
         Dim GDP As New GdPicturePDF()
@@ -454,7 +458,11 @@ Partial Public Class frmgdpict_scanner
         ' returns 100. The Single is rounded to Integer on return, so 299.6 gives 300.
         Dim DPI As Single = 100.0F
         Try
-            GDP.LoadFromFile(path, False)
+            If GDP.LoadFromFile(path, False) <> GdPictureStatus.OK Then
+                GDP.Dispose()
+                Return 0
+            End If
+            GDP.SelectPage(page)
             Dim intPagecount = GDP.GetPageImageCount()
             'extract page
             Dim gdPictureImage As Integer
