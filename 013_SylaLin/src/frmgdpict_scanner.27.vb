@@ -296,9 +296,10 @@ Partial Public Class frmgdpict_scanner
 					End If
 
 					' This flag blocks a nested run while the file details, master row and gallery
-					' are being rewritten. It is cleared only after FillGallery returns.
+					' are being rewritten. It is cleared once this update ends, whether or not it succeeds.
 					If Not blnupdating Then
 						blnupdating = True
+						Try
 						SETLOCKED_FILENAMEDESCNOTE()
 						Dim strvfpath As String
 						' With no focused node, or with the root "DV" node focused, the document
@@ -318,7 +319,7 @@ Partial Public Class frmgdpict_scanner
 						End If
 						' Both lookups take row 0 and assume the document has a FILEDETAILS row
 						' and a MASTER row. If either is missing, the exception is caught and
-						' logged, and blnupdating stays set.
+						' logged, and blnupdating is cleared.
 						dr = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & dvf.DocId & "'")
 						Dim drMaster() As DataRow
 						drMaster = dsscan.Tables("MASTER").Select("DOCID='" & dvf.DocId & "'")
@@ -330,7 +331,9 @@ Partial Public Class frmgdpict_scanner
 						drMaster(0)("DOCNAME") = dr(0)("NAME").ToString()
 						sylaLin.UpdateDocumentName(drMaster(0)("DOCID"), drMaster(0)("DOCNAME"))
 						sylaLin.FillGallery(SelectDocPosition.CurrentPos, dvf.DocId, -1)
-						blnupdating = False
+						Finally
+							blnupdating = False
+						End Try
 					End If
 				End If
 			End If
