@@ -126,7 +126,7 @@ Partial Public Class frmgdpict_scanner
                 End If
                 ' The first page of a batch, or any point before a page has been saved, never
                 ' opens a document. A leading blank page therefore does not create an empty one.
-                ' This branch does not reset ipgs_in_file.
+                ' This branch resets ipgs_in_file when it opens a document.
                 If ipgs_in_file = 0 Then
                     blnBlankPage = False
                 Else
@@ -144,6 +144,7 @@ Partial Public Class frmgdpict_scanner
                         End If
                         ' iDocucnt serves as both DOCID and ORDERID. Pages saved from here on
                         ' carry this DOCID, so they belong to the new document.
+                        ipgs_in_file = 0
                         iDocucnt = iDocucnt + 1
                         dtMaster = dsscan.Tables("MASTER").NewRow()
                         dtMaster("DOCID") = iDocucnt
@@ -703,9 +704,9 @@ Partial Public Class frmgdpict_scanner
                 ''#5511 Documents are not getting separate for same Barcode value
                 ''Check Condition for Separation with  Barcode Value Option
                 Dim previoudvalues = lstBarcodeValues.Where(Function(n) arrBarcode.Contains(n.barcodesymb1D)) _
-                    .Union(lstBarcodeValues.Where(Function(n) arrBarcode.Contains(n.barcodesybPDF417))) _
-                    .Union(lstBarcodeValues.Where(Function(n) arrBarcode.Contains(n.barcodesybPDF417))) _
-                    .Union(lstBarcodeValues.Where(Function(n) arrBarcode.Contains(n.barcodesymbDM))) _
+                    .Union(lstBarcodeValues.Where(Function(n) n.barcodesybPDF417 = 1 AndAlso arrBarcode.Contains("PDF417"))) _
+                    .Union(lstBarcodeValues.Where(Function(n) n.barcodesymbQR = 1 AndAlso arrBarcode.Contains("QR Code"))) _
+                    .Union(lstBarcodeValues.Where(Function(n) n.barcodesymbDM = 1 AndAlso arrBarcode.Contains("Data Matrix"))) _
                     .OrderBy(Function(n) n.Y).ThenBy(Function(n) n.X)
                 ' Candidates are sorted by Y and then X, so index 0 is the top-most, left-most
                 ' separator barcode. Only that barcode's value is compared.
@@ -791,10 +792,10 @@ Partial Public Class frmgdpict_scanner
 
                     ' Barcodes of the value symbologies, in top-to-bottom, left-to-right order.
                     ' Position i is matched against N - 1 in the settings rows.
-                    Dim current_val_AfterScanned = lstBarcodeValues_afterSep.Where(Function(n) arrBarcode.Contains(n.barcodesymb1D)) _
-                        .Union(lstBarcodeValues_afterSep.Where(Function(n) arrBarcode.Contains(n.barcodesybPDF417))) _
-                        .Union(lstBarcodeValues_afterSep.Where(Function(n) arrBarcode.Contains(n.barcodesybPDF417))) _
-                        .Union(lstBarcodeValues_afterSep.Where(Function(n) arrBarcode.Contains(n.barcodesymbDM))) _
+                    Dim current_val_AfterScanned = lstBarcodeValues_afterSep.Where(Function(n) arrBarcodeCurrentScanned.Contains(n.barcodesymb1D)) _
+                        .Union(lstBarcodeValues_afterSep.Where(Function(n) n.barcodesybPDF417 = 1 AndAlso arrBarcodeCurrentScanned.Contains("PDF417"))) _
+                        .Union(lstBarcodeValues_afterSep.Where(Function(n) n.barcodesymbQR = 1 AndAlso arrBarcodeCurrentScanned.Contains("QR Code"))) _
+                        .Union(lstBarcodeValues_afterSep.Where(Function(n) n.barcodesymbDM = 1 AndAlso arrBarcodeCurrentScanned.Contains("Data Matrix"))) _
                         .OrderBy(Function(n) n.Y).ThenBy(Function(n) n.X)
 
                     If current_val_AfterScanned.Count > 0 Then
@@ -1086,6 +1087,7 @@ Partial Public Class frmgdpict_scanner
                         If strpropid(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
                             strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Remove(strpropid(0).Item("NAME").ToString.Length - getExtension().Length).Replace("♠", "")
                         End If
+                        strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Replace("♠", "")
 
                         strmasteridtemp(0).Item("DOCNAME") = strpropid(0).Item("NAME").ToString.Replace("♠", "")
                         sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
