@@ -109,11 +109,11 @@ Partial Public Class frmgdpict_scanner
                         Else
 
                             If row("FILENAME").ToLower(Cl_En).EndsWith("jpg") Then
-                                oGdPictureImaging.SaveAsJPEG(imageId, row("FILENAME").ToString & ".jpg")
+                                oGdPictureImaging.SaveAsJPEG(imageId, row("FILENAME").ToString)
                             ElseIf row("FILENAME").ToLower(Cl_En).EndsWith("bmp") Then
-                                oGdPictureImaging.SaveAsBMP(imageId, row("FILENAME").ToString & ".bmp")
+                                oGdPictureImaging.SaveAsBMP(imageId, row("FILENAME").ToString)
                             ElseIf row("FILENAME").ToLower(Cl_En).EndsWith("png") Then
-                                oGdPictureImaging.SaveAsPNG(imageId, row("FILENAME").ToString & ".png")
+                                oGdPictureImaging.SaveAsPNG(imageId, row("FILENAME").ToString)
                             End If
                         End If
                         ' A PAGEID is recorded only for pages that loaded (imageId not 0), so
@@ -206,11 +206,11 @@ Partial Public Class frmgdpict_scanner
                         Else
 
                             If row("FILENAME").ToLower(Cl_En).EndsWith("jpg") Then
-                                oGdPictureImaging.SaveAsJPEG(imageId, row("FILENAME").ToString & ".jpg")
+                                oGdPictureImaging.SaveAsJPEG(imageId, row("FILENAME").ToString)
                             ElseIf row("FILENAME").ToLower(Cl_En).EndsWith("bmp") Then
-                                oGdPictureImaging.SaveAsBMP(imageId, row("FILENAME").ToString & ".bmp")
+                                oGdPictureImaging.SaveAsBMP(imageId, row("FILENAME").ToString)
                             ElseIf row("FILENAME").ToLower(Cl_En).EndsWith("png") Then
-                                oGdPictureImaging.SaveAsPNG(imageId, row("FILENAME").ToString & ".png")
+                                oGdPictureImaging.SaveAsPNG(imageId, row("FILENAME").ToString)
                             End If
                         End If
                         arrscan.Add(row("PAGEID"))
@@ -282,11 +282,11 @@ Partial Public Class frmgdpict_scanner
                             Else
 
                                 If dRow1("FILENAME").ToLower(Cl_En).EndsWith("jpg") Then
-                                    oGdPictureImaging.SaveAsJPEG(imageId, dRow1("FILENAME").ToString & ".jpg")
+                                    oGdPictureImaging.SaveAsJPEG(imageId, dRow1("FILENAME").ToString)
                                 ElseIf dRow1("FILENAME").ToLower(Cl_En).EndsWith("bmp") Then
-                                    oGdPictureImaging.SaveAsBMP(imageId, dRow1("FILENAME").ToString & ".bmp")
+                                    oGdPictureImaging.SaveAsBMP(imageId, dRow1("FILENAME").ToString)
                                 ElseIf dRow1("FILENAME").ToLower(Cl_En).EndsWith("png") Then
-                                    oGdPictureImaging.SaveAsPNG(imageId, dRow1("FILENAME").ToString & ".png")
+                                    oGdPictureImaging.SaveAsPNG(imageId, dRow1("FILENAME").ToString)
                                 End If
                             End If
                             arrscan.Add(dRow1("PAGEID"))
