@@ -408,6 +408,9 @@ Partial Public Class frmgdpict_scanner
                                 strVer = strVer.Replace(",PDF417", "")
                                 strVer = strVer.Replace(",QR Code", "")
                                 strVer = strVer.Replace(",Data Matrix", "")
+                                strVer = strVer.Replace("PDF417", "")
+                                strVer = strVer.Replace("QR Code", "")
+                                strVer = strVer.Replace("Data Matrix", "")
                             Else
                                 strVer = strVer.Replace("PDF417", "")
                                 strVer = strVer.Replace("QR Code", "")
@@ -618,6 +621,9 @@ Partial Public Class frmgdpict_scanner
                             strscndpbr = strscndpbr.Replace(",PDF417", "")
                             strscndpbr = strscndpbr.Replace(",QR Code", "")
                             strscndpbr = strscndpbr.Replace(",Data Matrix", "")
+                            strscndpbr = strscndpbr.Replace("PDF417", "")
+                            strscndpbr = strscndpbr.Replace("QR Code", "")
+                            strscndpbr = strscndpbr.Replace("Data Matrix", "")
                         Else
                             strscndpbr = strscndpbr.Replace("PDF417", "")
                             strscndpbr = strscndpbr.Replace("QR Code", "")
@@ -1088,7 +1094,7 @@ Partial Public Class frmgdpict_scanner
                                             Next
                                             PropProfSim.dsFl_Prof.Tables("PROPERTIES").AcceptChanges()
                                         End If
-                                        PropProfSim.setFiledetailsprofiledata(iDocucnt.ToString, strDocName, strbcdfolderid, section, RemoveUnreadablechrs(txtSimDesc.Text.Trim), "", OCRProf.No_OCR, strNotes, -1, "", ".pdf", False, False, True)
+                                        PropProfSim.setFiledetailsprofiledata(iDocucnt.ToString, strDocName, strbcdfolderid, section, RemoveUnreadablechrs(txtSimDesc.Text.Trim), "", OCRProf.No_OCR, strNotes, -1, "", strfileextn, False, False, True)
                                     Else
                                         Dim drproperty = (From n In PropProfSim.dsFl_Prof.Tables("PROPERTIES") Select n Where n("DOCID") = iDocucnt.ToString)
                                         If drproperty.Count > 0 Then
@@ -1097,7 +1103,7 @@ Partial Public Class frmgdpict_scanner
                                             Next
                                             PropProfSim.dsFl_Prof.Tables("PROPERTIES").AcceptChanges()
                                         End If
-                                        PropProfSim.setFiledetailsprofiledata(iDocucnt.ToString, strDocName, strbcdfolderid, "", strDesciption, "", OCRProf.No_OCR, strNotes, -1, "", ".pdf", False, False, True)
+                                        PropProfSim.setFiledetailsprofiledata(iDocucnt.ToString, strDocName, strbcdfolderid, "", strDesciption, "", OCRProf.No_OCR, strNotes, -1, "", strfileextn, False, False, True)
 
                                     End If
                                     drfiledetails = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt.ToString & "'")
@@ -1232,6 +1238,7 @@ Partial Public Class frmgdpict_scanner
                     Else
                         ires = 3
                     End If
+                    obj.Dispose()
                     If ires <> 3 Then
                         blnresponse = True
 
