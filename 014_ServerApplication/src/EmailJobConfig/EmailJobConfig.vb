@@ -562,7 +562,7 @@ Namespace EmailJobConfig
                 FieldSize.Add(4)
 
 
-                If String.IsNullOrEmpty(Monthday) Then
+                If Monthday = 0 Then
                     Monthday = -99
                 End If
                 field.Add("MONTHDAY")
@@ -611,6 +611,7 @@ Namespace EmailJobConfig
                     fieldvalues.Add(rfile)
                     objDB.storeProcedureDataTable("UPDATEATTACHMENTS", fields, fieldvalues)
                 Next
+                Return True
 
             Catch ex As Exception
                 WriteLogServer(ex.ToString())
