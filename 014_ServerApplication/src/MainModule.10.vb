@@ -336,14 +336,16 @@ Partial Module MainModule
         Try
             ' A missing key makes OpenSubKey return Nothing and the call throw, which returns
             ' False. A missing value reads as "" through CStr.
-            blnInstalled = CBool(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("InstallDBbyUs"))
-            ' The module fields are assigned even when the check below fails, so they may hold
-            ' partial settings afterwards.
-            SApwd = CStr(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("SAPwd"))
-            sqlInstanceName = CStr(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("SQLInstanceName"))
-            AdminPwd = CStr(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("Adminpwd"))
-            DBName = CStr(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("DBName"))
-            strDocsLocation = CStr(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("DocsLocation"))
+            Using srvKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server")
+                blnInstalled = CBool(srvKey.GetValue("InstallDBbyUs"))
+                ' The module fields are assigned even when the check below fails, so they may hold
+                ' partial settings afterwards.
+                SApwd = CStr(srvKey.GetValue("SAPwd"))
+                sqlInstanceName = CStr(srvKey.GetValue("SQLInstanceName"))
+                AdminPwd = CStr(srvKey.GetValue("Adminpwd"))
+                DBName = CStr(srvKey.GetValue("DBName"))
+                strDocsLocation = CStr(srvKey.GetValue("DocsLocation"))
+            End Using
 
             ' All five settings must be non-empty. The InstallDBbyUs value is not part of this
             ' check.
@@ -394,6 +396,7 @@ Partial Module MainModule
                 If (fpath.ToUpper(Cl_En).EndsWith("PDF")) Then
                     oGDPViewver.DisplayFromFile(fpath)
                     If (InputPDF.LoadFromFile(fpath, False) = GdPicture10.GdPictureStatus.OK) Then
+                        InputPDF.SelectPage(intCurrPage)
                         m_main_Img = InputPDF.RenderPageToGdPictureImage(50, True)
                         InputPDF.CloseDocument()
                     Else
@@ -423,9 +426,9 @@ Partial Module MainModule
 
                     Dim bmp As New Drawing.Bitmap(oGdPictureImaging.GetBitmapFromGdPictureImage(ThumbnailID))
                     bmp.Save(mStream, System.Drawing.Imaging.ImageFormat.Png)
-                    ' A VB array bound is the upper index, so the array holds Length + 1 bytes and
-                    ' the last byte stays zero.
-                    arrImageBytes = New Byte(mStream.Length) {}
+                    ' A VB array bound is the upper index, so the bound is Length - 1 to hold
+                    ' exactly Length bytes.
+                    arrImageBytes = New Byte(mStream.Length - 1) {}
                     mStream.Position = 0
                     mStream.Read(arrImageBytes, 0, Convert.ToInt32(mStream.Length))
                     mStream.Close()
@@ -433,6 +436,7 @@ Partial Module MainModule
                     bmp.Dispose()
                 End If
                 oGdPictureImaging.ReleaseGdPictureImage(ThumbnailID)
+                ThumbnailID = 0
             End If
             ' This releases the main image and closes the viewer document, so repeated calls do
             ' not keep handles open.
@@ -440,6 +444,11 @@ Partial Module MainModule
 
             Return arrImageBytes
         Catch ex As Exception
+            If ThumbnailID Then
+                oGdPictureImaging.ReleaseGdPictureImage(ThumbnailID)
+                ThumbnailID = 0
+            End If
+            ReleaseGDPImage()
 
             WriteLogServer(ex.ToString)
             If show_error Then
@@ -472,10 +481,10 @@ Partial Module MainModule
             ' throws if the service is absent. When the database was not installed by the product,
             ' the result is always True.
             If CBool(CStr(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("InstallDBbyUs"))) = True Then
-                Dim sc As New ServiceProcess.ServiceController("SQL Server (MELRANEX)")
+                Using sc As New ServiceProcess.ServiceController("SQL Server (MELRANEX)")
 
-                sc.Status.ToString()
-                sc.Dispose()
+                    sc.Status.ToString()
+                End Using
             End If
             Return True
         Catch ex As Exception
@@ -575,9 +584,15 @@ Partial Module MainModule
             Dim path As String
             Dim regKey As Microsoft.Win32.RegistryKey
             regKey = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\" + serviceName)
-            ' Quotes are stripped, but the arguments after the executable stay in the path for
-            ' every service except the one handled below.
-            path = regKey.GetValue("ImagePath").ToString().Replace("""", "")
+            Try
+                ' Quotes are stripped, but the arguments after the executable stay in the path for
+                ' every service except the one handled below.
+                path = regKey.GetValue("ImagePath").ToString().Replace("""", "")
+            Finally
+                If regKey IsNot Nothing Then
+                    regKey.Close()
+                End If
+            End Try
             ' The SQL image path carries arguments after the executable. Cutting at the last
             ' backslash and appending the file name leaves the bare executable path. For example,
             ' C:\X\Binn\sqlservr.exe -sMELRANEX becomes C:\X\Binn\sqlservr.exe.
