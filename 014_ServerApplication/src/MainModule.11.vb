@@ -63,6 +63,7 @@ Partial Module MainModule
                     Shell(Chr(34) & Application.StartupPath & "\InstallUtil.exe" & Chr(34) & " " & Chr(34) & Application.StartupPath & "\dvemlcap.exe" & Chr(34) & " /name=MelranexEmailCapture  /desc=" & Chr(34) & "Captures emails & attachments from various email accounts" & Chr(34) & " /account=localsystem /LogFile=" & Chr(34) & Chr(34) & " ", 0, True)
                 End If
             End If
+            Return True
         Catch ex As Exception
             WriteLogServer(ex.ToString())
             If show_error = True Then MessageBox.Show(ex.ToString())
