@@ -80,6 +80,8 @@ Partial Module MainModule
         Catch expSql As Exception
             WriteLogServer(expSql.ToString())
             If show_error Then MsgBox(expSql.ToString())
+        Finally
+            objConnection.Dispose()
         End Try
     End Sub
     ''' <summary>
@@ -214,6 +216,9 @@ Partial Module MainModule
                 MessageBox.Show(ex.ToString)
             End If
             Return False
+        Finally
+            connForAtach.Dispose()
+            If srvConn IsNot Nothing Then srvConn.Disconnect()
         End Try
     End Function
     ''' <summary>
