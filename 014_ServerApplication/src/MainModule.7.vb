@@ -249,6 +249,10 @@ Partial Module MainModule
         Catch ex As Exception
             WriteLogServer(ex.ToString)
             If show_error = True Then MessageBox.Show(ex.ToString)
+        Finally
+            If Not IsNothing(conn) Then
+                If conn.State = ConnectionState.Open Then conn.Close()
+            End If
         End Try
     End Function
     Public Function enableFileStream(instname As String) As Boolean
