@@ -320,6 +320,8 @@ Partial Module MainModule
             End If
             mo.Dispose()
         Next
+        moc.Dispose()
+        mc.Dispose()
         ' If no adapter has IP enabled, the result is an empty string. Otherwise the colons are
         ' removed, so "00:1A:2B:3C:4D:5E" becomes "001A2B3C4D5E".
         mac2 = mac2.Replace(":", "")
@@ -352,8 +354,8 @@ Partial Module MainModule
 
                 strDomainUserName = strDomainUserName.Substring(0, strDomainUserName.IndexOf("\"))
 
-                ' The machine name is compared without regard to case, but the literals below are
-                ' compared exactly, so "LOCALHOST" passes.
+                ' The machine name and "localhost" are compared without regard to case, and the
+                ' other literals below are compared exactly.
                 If String.Compare(strDomainUserName, System.Environment.MachineName, True) = 0 Then
                     Return False
                 ElseIf strDomainUserName = "127.0.0.1" Then
@@ -362,7 +364,7 @@ Partial Module MainModule
                     Return False
                 ElseIf strDomainUserName = "." Then
                     Return False
-                ElseIf strDomainUserName = "localhost" Then
+                ElseIf String.Compare(strDomainUserName, "localhost", True) = 0 Then
                     Return False
                 Else
                     Return True
