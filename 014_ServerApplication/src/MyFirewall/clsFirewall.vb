@@ -23,9 +23,16 @@ Public Class clsFirewall
                 fw.Enabled = True
                 fw.InterfaceTypes = "All"
                 Dim fwPolicy2 As INetFwPolicy2 = TryCast(Activator.CreateInstance(Type.GetTypeFromProgID("HnetCfg.FwPolicy2")), INetFwPolicy2)
-                ' Remove takes only the rule name, so the other properties set above do not narrow
-                ' what is removed.
-                fwPolicy2.Rules.Remove(fw.Name)
+                ' Remove takes only the rule name, so the rule matching both name and path is given
+                ' a unique name first and removed by that name.
+                Dim theRule As INetFwRule
+                For Each theRule In fwPolicy2.Rules
+                    If theRule.Name = fw.Name And theRule.ApplicationName = fw.ApplicationName Then
+                        theRule.Name = Guid.NewGuid().ToString()
+                        fwPolicy2.Rules.Remove(theRule.Name)
+                        Exit For
+                    End If
+                Next theRule
             End If
         Catch ex As Exception
             WriteLogServer(ex.ToString)
