@@ -68,7 +68,7 @@ Namespace SvcInstaller
                 Dim sc_handle As IntPtr = OpenSCManager(Nothing, Nothing, SC_MANAGER_CREATE_SERVICE)
 
                 If sc_handle.ToInt32() <> 0 Then
-                    Dim sv_handle As IntPtr = CreateService(sc_handle, strDisplayName, strServiceName, SERVICE_ALL_ACCESS, SERVICE_WIN32_OWN_PROCESS, SERVICE_AUTO_START, SERVICE_ERROR_NORMAL, strServiceBinExe, Nothing, 0, Nothing, Nothing, Nothing)
+                    Dim sv_handle As IntPtr = CreateService(sc_handle, strServiceName, strDisplayName, SERVICE_ALL_ACCESS, SERVICE_WIN32_OWN_PROCESS, SERVICE_AUTO_START, SERVICE_ERROR_NORMAL, strServiceBinExe, Nothing, 0, Nothing, Nothing, Nothing)
 
                     ' A zero handle means creation failed, for example because a service with that
                     ' name already exists.
@@ -78,6 +78,7 @@ Namespace SvcInstaller
                         ' The service is started now rather than at the next boot, and it receives
                         ' no argument strings.
                         StartService(sv_handle, 0, Nothing)
+                        CloseServiceHandle(sv_handle)
                         CloseServiceHandle(sc_handle)
                     End If
                 End If
@@ -105,6 +106,7 @@ Namespace SvcInstaller
                     ' stopped and every open handle to it is closed, and a nonzero result means
                     ' the mark succeeded.
                     Dim i As Integer = DeleteService(svc_hndl)
+                    CloseServiceHandle(svc_hndl)
                     If i <> 0 Then
                         CloseServiceHandle(sc_hndl)
                         Return True
@@ -113,6 +115,7 @@ Namespace SvcInstaller
                         Return False
                     End If
                 Else
+                    CloseServiceHandle(sc_hndl)
                     Return False
                 End If
             Else
