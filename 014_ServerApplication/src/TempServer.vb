@@ -12,17 +12,17 @@ Public Class TempServer
         Default_xmlIcon()
     End Sub
     Public Sub Default_xmlIcon()
+        Dim stream As FileStream = Nothing
         Try
-            Dim stream As FileStream
             Dim FileContent() As Byte
             Dim SqlStr As String
             connectionString = "Data Source=sqlhost.example\melranex;Initial Catalog=dvsb;User ID=sa;password =<password>"
             conn = New SqlConnection(connectionString)
             'Insert the xml
             stream = New FileStream(Application.StartupPath & "\DefaultFiles\XML\MelranexSB.xml", FileMode.Open, FileAccess.Read)
-            ' ReDim takes an upper bound, so the array is one byte longer than the file and that
-            ' zero byte is stored too: a 1,024-byte file gives 1,025 bytes.
-            ReDim FileContent(stream.Length)
+            ' ReDim takes an upper bound, so the last index is one less than the file length and
+            ' exactly the file's bytes are stored: a 1,024-byte file gives 1,024 bytes.
+            ReDim FileContent(stream.Length - 1)
             stream.Position = 0
             stream.Read(FileContent, 0, stream.Length)
             stream.Close()
@@ -53,7 +53,7 @@ Public Class TempServer
             'Insert Folder Icons
             For Each foundFile As String In Directory.GetFiles(Application.StartupPath & "\DefaultFiles\FOLDERICON")
                 stream = New FileStream(foundFile, FileMode.Open, FileAccess.Read)
-                ReDim FileContent(stream.Length)
+                ReDim FileContent(stream.Length - 1)
                 stream.Position = 0
                 stream.Read(FileContent, 0, stream.Length)
                 stream.Close()
@@ -73,7 +73,7 @@ Public Class TempServer
             'Insert Cabinets or Drawer Icons
             For Each foundFile As String In Directory.GetFiles(Application.StartupPath & "\DefaultFiles\CABINETICON")
                 stream = New FileStream(foundFile, FileMode.Open, FileAccess.Read)
-                ReDim FileContent(stream.Length)
+                ReDim FileContent(stream.Length - 1)
                 stream.Position = 0
                 stream.Read(FileContent, 0, stream.Length)
                 stream.Close()
@@ -94,6 +94,9 @@ Public Class TempServer
             If show_error = True Then
                 MessageBox.Show(ex.ToString)
             End If
+        Finally
+            If stream IsNot Nothing Then stream.Dispose()
+            If conn IsNot Nothing Then conn.Close()
         End Try
     End Sub
 End Class
