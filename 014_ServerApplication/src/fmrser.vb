@@ -310,6 +310,7 @@ Imports Microsoft.SqlServer.Management.Common
 
             Dim strmStream As New FileStream(appPath + "MsgReader.dll", FileMode.Create)
             ReadWriteStream(Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(Me.GetType, "MsgReader.dll"), strmStream)
+            strmStream.Close()
 
         Catch Excepta As Exception
 
@@ -320,8 +321,8 @@ Imports Microsoft.SqlServer.Management.Common
     End Sub
 
     ''' <summary>
-    ''' Copies in 4096-byte chunks until Read returns 0. Both streams are closed only after a
-    ''' complete copy, so the caller does not close them.
+    ''' Copies in 4096-byte chunks until Read returns 0. Both streams are closed after a
+    ''' complete copy; the caller also closes the output stream in case the copy fails.
     ''' </summary>
     Private Sub ReadWriteStream(ByRef readStream As Stream, ByRef writeStream As Stream)
         Dim intBufferLen As Integer = 4096
@@ -756,7 +757,7 @@ Imports Microsoft.SqlServer.Management.Common
             Dim oSrvConnection As New ServerConnection(sqlInstanceName, dbUserName, SApwd)
             Dim oServer As New Server(oSrvConnection)
 
-            If Not oServer.Databases(DBName) Is System.DBNull.Value Then
+            If Not oServer.Databases(DBName) Is Nothing Then
                 oServer.KillAllProcesses(DBName)
             End If
 
@@ -1154,6 +1155,7 @@ Imports Microsoft.SqlServer.Management.Common
     ''' </summary>
     Public Sub deleteEmailOutboundTasks()
         Dim SQLConnection As SqlClient.SqlConnection = Nothing
+        Dim m_objSQLDB As DBOperation.clsSQLDBOperation = Nothing
         Try
             '//remove tasks if email jobs
             Dim SRV As String = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("SQLInstanceName")
@@ -1164,7 +1166,6 @@ Imports Microsoft.SqlServer.Management.Common
             Dim DBUser As String = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("DBUser")
 
             Dim dtTable As New DataTable, dr As DataRow
-            Dim m_objSQLDB As DBOperation.clsSQLDBOperation
             Dim strConStr As String = GetSQLConnectionStringBuilder(SRV, "DVSBSA", SApWD, DB)
             m_objSQLDB = New DBOperation.clsSQLDBOperation(strConStr)
 
@@ -1185,6 +1186,7 @@ Imports Microsoft.SqlServer.Management.Common
 
             If show_error Then MessageBox.Show(ex.ToString)
         Finally
+            If m_objSQLDB IsNot Nothing AndAlso m_objSQLDB.blnConOpen Then m_objSQLDB.closeConnection()
             If Not SQLConnection Is Nothing AndAlso SQLConnection.State = ConnectionState.Open Then SQLConnection.Close() : SqlClient.SqlConnection.ClearAllPools()
         End Try
     End Sub
