@@ -182,6 +182,8 @@ Public Class frmAddMask
             WriteLogServer(ex.ToString)
             If show_error Then
                 MessageBox.Show(ex.ToString)
+            Else
+                DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, strDVTitleClient, MessageBoxButtons.OK)
             End If
         End Try
     End Sub
