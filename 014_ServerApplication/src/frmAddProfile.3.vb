@@ -311,7 +311,7 @@ Partial Public Class frmAddProfile
         Try
             ' Returns one row per assigned property, ordered by SEQUENCE, so the grid keeps the
             ' profile's order. The profile columns repeat on every row. A profile with no
-            ' properties returns no rows, so its name and description stay blank.
+            ' properties returns no rows, so its header is read from PROFILE after the loop.
             dsProfProp = objDB.cmdDataset("SELECT PROFILE.PROFILEID,PROFILE.PROFILENAME,PROFILE.PROFILEDESC,PROFILE.ISLIVE, PROFILEPROPERTIES.PROFILEID,PROFILEPROPERTIES.PROPERTYID,PROFILEPROPERTIES.REQUIREDFIELD,PROFILEPROPERTIES.DEFAULTVALUE,PROPERTIES.PROPERTYID,PROPERTIES.PROPERTYNAME,PROPERTIES.PROPERTYDESC,PROPERTIES.DATATYPE,PROPERTIES.INHERITED,PROPERTIES.PROPERTYFLAG FROM PROFILE,PROPERTIES,PROFILEPROPERTIES WHERE (PROFILE.PROFILEID='" & strSafeProfID & "') AND (PROFILEPROPERTIES.PROFILEID='" & strSafeProfID & "') AND (PROFILEPROPERTIES.PROPERTYID=PROPERTIES.PROPERTYID)" & "ORDER BY PROFILEPROPERTIES.SEQUENCE")
             Dim drowMain As DataRow
             For Each drowMain In dsProfProp.Tables(0).Rows
@@ -337,7 +337,7 @@ Partial Public Class frmAddProfile
                 ' default is left as DBNull.
                 If drowMain("DATATYPE").ToString.ToUpper(Cl_En) = "DATE" Then
                     If Not (drowMain("DEFAULTVALUE").ToString Is Nothing Or drowMain("DEFAULTVALUE").ToString = "") Then
-                        drowProp("DEFAULT VALUE") = GalbeRio.ModMain.formatdate(CStr(drowMain("DEFAULTVALUE"))).Date
+                        drowProp("DEFAULT VALUE") = GalbeRio.ModMain.formatdate(CStr(drowMain("DEFAULTVALUE"))).Date.ToShortDateString()
                     End If
                 Else
                     drowProp("DEFAULT VALUE") = drowMain("DEFAULTVALUE")
@@ -350,6 +350,16 @@ Partial Public Class frmAddProfile
 
                 dtProp.Rows.Add(drowProp)
             Next
+
+            If dsProfProp.Tables(0).Rows.Count = 0 Then
+                Dim dtProfHdr As DataTable = ParamTable("SELECT PROFILENAME,PROFILEDESC,ISLIVE FROM PROFILE WHERE PROFILEID=@P0", strProfID)
+                If dtProfHdr.Rows.Count > 0 Then
+                    txtProfile.Text = dtProfHdr.Rows(0)("PROFILENAME").ToString
+                    org_profname = txtProfile.Text 'profile name before modifying
+                    txtDescr.Text = dtProfHdr.Rows(0)("PROFILEDESC").ToString
+                    blnisliveprofile = CType(dtProfHdr.Rows(0)("ISLIVE"), Boolean)
+                End If
+            End If
 
             objDB.sqlcmd.Dispose()
 
