@@ -97,6 +97,7 @@ Partial Public Class frmAddProfile
 
                     ' Selected handles are deleted from highest to lowest, so removing one row
                     ' does not shift the handles of rows still waiting to be deleted.
+                    Array.Sort(intPropSelectRows)
                     For intDelLoop As Integer = intPropSelectRows.Length - 1 To 0 Step -1
                         gvAvailProp.DeleteRow(intPropSelectRows(intDelLoop))
                     Next
@@ -189,16 +190,19 @@ Partial Public Class frmAddProfile
             If intRemoveMode = 0 Then
 
                 If gvAssgProp.SelectedRowsCount > 0 Then
-                    Dim proprowid As String = gvAssgProp.GetRowCellValue(gvAssgProp.FocusedRowHandle, gvAssgProp.Columns("PROPERTYID")).ToString()
-                    ' The focused row's PROPERTYID is matched against the FORMAT column of
-                    ' dtprofMap; any hit shows DP0004 and leaves both lists unchanged.
-                    Dim count As Integer = dtprofMap.Select("FORMAT LIKE '%" & proprowid & "%'").Count
-                    If count > 0 Then
-                        XtraMessageBox.Show(Message("DP0004"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                        Exit Sub
-                    End If
+                    For Each intChkRow As Integer In gvAssgProp.GetSelectedRows()
+                        Dim proprowid As String = gvAssgProp.GetRowCellValue(intChkRow, gvAssgProp.Columns("PROPERTYID")).ToString()
+                        ' Each selected row's PROPERTYID is matched against the FORMAT column of
+                        ' dtprofMap; any hit shows DP0004 and leaves both lists unchanged.
+                        Dim count As Integer = dtprofMap.Select("FORMAT LIKE '%" & proprowid & "%'").Count
+                        If count > 0 Then
+                            XtraMessageBox.Show(Message("DP0004"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                            Exit Sub
+                        End If
+                    Next
 
                     Dim intSelRows() As Integer = gvAssgProp.GetSelectedRows()
+                    Array.Sort(intSelRows)
 
                     For intRowLoop As Integer = 0 To gvAssgProp.SelectedRowsCount - 1
                         ' AddNewRow focuses the new row, so each SetRowCellValue on
@@ -212,13 +216,15 @@ Partial Public Class frmAddProfile
                         gvAvailProp.SetRowCellValue(gvAvailProp.FocusedRowHandle, "INHERITED", gvAssgProp.GetRowCellValue(intSelRows(intRowLoop), gvAssgProp.Columns("INHERITED")))
                         gvAvailProp.SetRowCellValue(gvAvailProp.FocusedRowHandle, "PROPERTYFLAG", gvAssgProp.GetRowCellValue(intSelRows(intRowLoop), gvAssgProp.Columns("PROPERTYFLAG")))
                     Next
-                    ' This reads the focused row, so it must run before the assigned rows are
-                    ' deleted below. Only the first matching rule row is removed and queued.
-                    Dim delete_extrule() As DataRow = dt_exttable.Select("PROPERTYIDS LIKE '%" & gvAssgProp.GetFocusedRowCellValue("PROPERTYID") & "%'")
-                    If delete_extrule.Length > 0 Then
-                        dt_exttable.Rows.Remove(delete_extrule(0))
-                        delete_ExtRules.Add(gvAssgProp.GetFocusedRowCellValue("EXTERNALID"))
-                    End If
+                    ' This reads the selected rows, so it must run before the assigned rows are
+                    ' deleted below. Only the first matching rule row per property is removed and queued.
+                    For Each intRuleRow As Integer In intSelRows
+                        Dim delete_extrule() As DataRow = dt_exttable.Select("PROPERTYIDS LIKE '%" & gvAssgProp.GetRowCellValue(intRuleRow, "PROPERTYID") & "%'")
+                        If delete_extrule.Length > 0 Then
+                            dt_exttable.Rows.Remove(delete_extrule(0))
+                            delete_ExtRules.Add(gvAssgProp.GetRowCellValue(intRuleRow, "EXTERNALID"))
+                        End If
+                    Next
 
                     ' Deleting from the highest handle down keeps the remaining entries of
                     ' intSelRows pointing at the right rows.
