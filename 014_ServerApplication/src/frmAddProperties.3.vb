@@ -163,14 +163,17 @@ Partial Public Class frmAddProperties
                         Dim objWait As WaitDialogForm
                         objWait = New WaitDialogForm("", My.Resources.App_Processing & My.Resources.App_PleaseWait, New System.Drawing.Size(315, 50))
                         objWait.Show()
-                        ' The stored row is renamed first, then PRO_UPDATEINDEXES carries the
-                        ' rename into the documents that hold the old value.
-                        objDB.cmdExecuteNonQuery(strSQL, Nothing, Nothing, Nothing, Nothing)
-                        ' UpdateFileData logs its own errors instead of raising them, so a failed
-                        ' document update does not stop this method from resetting the form.
-                        UpdateFileData(strOldPropValue, txtValue.Text.Trim, strPropID)
-                        objWait.Close()
-                        objWait.Dispose()
+                        Try
+                            ' The stored row is renamed first, then PRO_UPDATEINDEXES carries the
+                            ' rename into the documents that hold the old value.
+                            objDB.cmdExecuteNonQuery(strSQL, Nothing, Nothing, Nothing, Nothing)
+                            ' UpdateFileData logs its own errors instead of raising them, so a failed
+                            ' document update does not stop this method from resetting the form.
+                            UpdateFileData(strOldPropValue, txtValue.Text.Trim, strPropID)
+                        Finally
+                            objWait.Close()
+                            objWait.Dispose()
+                        End Try
                     End If
                     txtValue.Text = ""
                     txtValue.Tag = ""
