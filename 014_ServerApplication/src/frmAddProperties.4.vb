@@ -156,7 +156,7 @@ Partial Public Class frmAddProperties
                                     maskvalue = "([0-9]{" & spnFixedDigit.Value & "}"
                                 End If
                                 If spnDecimal.Value > 0 Then
-                                    maskvalue = maskvalue & "\.)[0-9]{" & spnDecimal.Value & "} "
+                                    maskvalue = maskvalue & "\.)[0-9]{" & spnDecimal.Value & "}"
                                 Else
                                     If maskvalue <> "" Then
                                         maskvalue = maskvalue + ")"
@@ -414,7 +414,11 @@ Partial Public Class frmAddProperties
                                 ElseIf spnDecimal.Value > 1 Then
                                     declength = Convert.ToString("".PadLeft(spnDecimal.Value, "0"))
                                 End If
-                                maskvalue = txtcurrencysymb.Text + intdigit + "." + declength
+                                If spnDecimal.Value = 0 Then
+                                    maskvalue = txtcurrencysymb.Text + intdigit
+                                Else
+                                    maskvalue = txtcurrencysymb.Text + intdigit + "." + declength
+                                End If
                             ElseIf CmbNumericMasks.SelectedItem.ToString.ToUpper(Cl_En) = "FIXED DIGITS" Then
                                 If spnFixedDigit.Value = 1 Then
                                     maskvalue = "([0-9]"
@@ -435,7 +439,11 @@ Partial Public Class frmAddProperties
                                 ' give "##0.00%".
                                 Dim intdigit As String = Convert.ToString("".PadLeft(2, "#")) + "0"
                                 Dim declength As String = Convert.ToString("".PadLeft(spnDecimal.Value, "0"))
-                                maskvalue = intdigit + "." + declength + "%"
+                                If spnDecimal.Value = 0 Then
+                                    maskvalue = intdigit + "%"
+                                Else
+                                    maskvalue = intdigit + "." + declength + "%"
+                                End If
                             End If
                             If maskvalue <> "" Then
                                 ' The existing mask is passed for editing only when it is a
@@ -469,6 +477,7 @@ Partial Public Class frmAddProperties
                                 If rowid1 <> "-1" Then
                                     objDB.cmdExecuteNonQuery("UPDATE PROPERTIES SET MASKID=NULL WHERE PROPERTYID='" & Replace(strPropID, "'", "''") & "'", Nothing, Nothing, Nothing, Nothing)
                                     objDB.cmdExecuteNonQuery("DELETE FROM MASK WHERE MASKID='" & Replace(rowid1, "'", "''") & "' AND MASKTYPE='NUMERIC_MASK'", Nothing, Nothing, Nothing, Nothing)
+                                    If maskid = rowid1 Then maskid = ""
                                 End If
 
                             End If
