@@ -197,7 +197,7 @@ Partial Public Class frmAddProperties
                     Else
                         ' Switching a new non-Text property to typed values discards any values
                         ' already entered.
-                        dsprop.Tables(0).Clear()
+                        If dsprop.Tables.Count > 0 Then dsprop.Tables(0).Clear()
                     End If
                 End If
                 cmdSave.Enabled = True
@@ -344,7 +344,7 @@ Partial Public Class frmAddProperties
 
             ' Leaving Text clears every stored value and disables the mask button.
             If cmbData.Text <> "Text" Then
-                If dsprop.Tables.Count > 0 Then
+                If dsprop.Tables.Count > 0 AndAlso Not (intSaveMode = 1 AndAlso strcmbdatatxt <> "" AndAlso strcmbdatatxt <> cmbData.Text) Then
                     dsprop.Tables(0).Clear()
                 End If
                 btnMask.Enabled = False
@@ -356,10 +356,12 @@ Partial Public Class frmAddProperties
                 If strcmbdatatxt <> "" AndAlso strcmbdatatxt <> cmbData.Text Then
                     If XtraMessageBox.Show(Message("PP8"), strDVTitleServer, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
 
-                        ' Restoring the old text raises this handler again, and tables were
-                        ' already cleared above if the old type was not Text.
+                        ' Restoring the old text raises this handler again, which clears the
+                        ' tables if the old type was not Text.
                         cmbData.Text = strcmbdatatxt
 
+                    ElseIf cmbData.Text <> "Text" AndAlso dsprop.Tables.Count > 0 Then
+                        dsprop.Tables(0).Clear()
                     End If
                     ' A stored Numeric property changed to Text loses its mask ID.
                     If cmbData.SelectedItem = "Text" And strDataType.ToUpper(Cl_En) = "NUMERIC" Then
@@ -397,7 +399,7 @@ Partial Public Class frmAddProperties
     Private Sub cmdExternalFile_Click(sender As Object, e As EventArgs) Handles cmdExternalFile.Click
 
         Dim LbItemTxt As String = txtProperty.Text
-        Dim objServProfiles As New frmPropFromFile
+        Using objServProfiles As New frmPropFromFile
         Dim dtCol As New DataTable
         dtCol.Columns.Add()
         Dim strColmnName As String
@@ -414,7 +416,7 @@ Partial Public Class frmAddProperties
                 LbItemTxt = dtCol.Rows(i).Item(0).ToString
 
                 ' Values already present in the table are skipped.
-                If (From row As DataRow In dsprop.Tables(0) Where row("PROPERTYVALUE") = LbItemTxt Select row).Count = 0 Then
+                If (From row As DataRow In dsprop.Tables(0) Where row("PROPERTYVALUE") = Trim(LbItemTxt) Select row).Count = 0 Then
                     Dim row As DataRow = dsprop.Tables(0).NewRow
                     ' All imported rows share PID -99999, so PID can't tell them apart; deletion
                     ' elsewhere matches on PROPERTYVALUE instead.
@@ -432,6 +434,7 @@ Partial Public Class frmAddProperties
 
             lbxValue.Refresh()
         End If
+        End Using
 
     End Sub
 
@@ -489,7 +492,7 @@ Partial Public Class frmAddProperties
 
     Private Sub btnAddConnetion_Click(sender As Object, e As EventArgs) Handles btnAddConnetion.Click
         Try
-            Dim objServProfiles As New frmDSNConnection
+            Using objServProfiles As New frmDSNConnection
             ' When the new dialog reports blnNoDSNFound it is never shown.
             If objServProfiles.blnNoDSNFound = True Then Exit Sub
 
@@ -525,6 +528,7 @@ Partial Public Class frmAddProperties
                     setTestQueryLabels(dbType)
                 End If
             End If
+            End Using
         Catch ex As Exception
             WriteLogServer(ex.ToString)
             If GalbeRio.ModMain.show_error = True Then
