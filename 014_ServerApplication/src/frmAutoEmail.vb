@@ -100,7 +100,7 @@ Public Class frmAutoEmail
     ''' </summary>
     Private Function setEmailSchedule(ByVal windowsTaskScheduler As WindowsTaskScheduler) As Integer
         Try
-            Dim ts As New TaskService
+            Using ts As New TaskService
             ' The task is keyed by JobName, so an existing task for the job is deleted first and
             ' saving replaces it instead of adding a second one.
             If ts.GetTask("Melranex Email Job - " & windowsTaskScheduler.JobName) IsNot Nothing Then
@@ -161,8 +161,9 @@ Public Class frmAutoEmail
             td.Actions.Add(New ExecAction("" & """" & Application.StartupPath & "\dvAutoEml.exe" & """" & "", windowsTaskScheduler.JobId.ToString, Nothing))
             ' This name must match the one used in GetTask and DeleteTask, or the next save will
             ' not find this task to replace it.
-            ts.RootFolder.RegisterTaskDefinition("Melranex Email Job - " & windowsTaskScheduler.JobName, td, TaskCreation.CreateOrUpdate, Nothing, Nothing, TaskLogonType.InteractiveToken)
+            ts.RootFolder.RegisterTaskDefinition("Melranex Email Job - " & windowsTaskScheduler.JobName, td, TaskCreation.CreateOrUpdate, "SYSTEM", Nothing, TaskLogonType.ServiceAccount)
             Return -1
+            End Using
         Catch exp As Exception
             ' A job is marked disabled only when OpenMode is False.
             If windowsTaskScheduler.OpenMode = False Then
