@@ -6,12 +6,12 @@ Public Class FrmBackupWarning
     Private Sub cmdOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOk.Click
         Try
             If chkBackup.Checked Then
-                Dim pclRegistryKey As RegistryKey
                 ' Writing under LocalMachine needs administrator rights. If it fails, the catch
                 ' logs it and the form stays open because Close is skipped.
-                pclRegistryKey = Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server")
-                ' Stored as the string "False", not a Boolean.
-                pclRegistryKey.SetValue("bkWarning", "False")
+                Using pclRegistryKey As RegistryKey = Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server")
+                    ' Stored as the string "False", not a Boolean.
+                    pclRegistryKey.SetValue("bkWarning", "False")
+                End Using
             End If
             Me.Close()
         Catch ex As Exception
