@@ -38,11 +38,11 @@ Public Class frmCopyWF
 
             objDB.storeProcedureNonQuery("WF_CREATEWORKFLOWBYID", arrPName, arrPValue)
 
-            ' Inside an outer transaction no result is set and the dialog stays open.
+            ' Inside an outer transaction the commit is left to its owner, but the result is still set.
             If blnMyTrans And objDB.blnTran Then
                 objDB.CommitTran()
-                Me.DialogResult = System.Windows.Forms.DialogResult.OK
             End If
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
 
 
             arrPName = Nothing
@@ -50,8 +50,9 @@ Public Class frmCopyWF
 
         Catch ex As Exception
             WriteLogError(LogLocation.Server, ex)
-            ' Errors are only logged, so the dialog stays open.
+            ' Errors are logged and shown, and the dialog stays open.
             If blnMyTrans And objDB.blnTran Then objDB.RollbackTran()
+            XtraMessageBox.Show(Me, ex.Message, strDVTitleServer, MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
         End Try
     End Sub
 
