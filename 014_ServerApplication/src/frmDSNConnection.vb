@@ -312,18 +312,19 @@ Public Class frmDSNConnection
                 End If
             Else
 
-                ' CreateSubKey opens the key for writing, or creates it if it is absent, so this
-                ' path needs write rights under HKEY_LOCAL_MACHINE.
+                ' OpenSubKey opens the keys read-only, so this path needs only read rights under
+                ' HKEY_LOCAL_MACHINE.
                 Dim UserRegKey As RegistryKey = Registry.LocalMachine
                 Dim UsersubKey As String
                 Dim s As RegistryKey
                 UsersubKey = "SOFTWARE\ODBC\ODBC.INI\ODBC Data Sources"
-                s = UserRegKey.CreateSubKey(UsersubKey)
+                s = UserRegKey.OpenSubKey(UsersubKey, False)
                 Dim a As String = s.GetValue(cmbDsnList.SelectedItem.ToString)
+                s.Close()
 
                 Dim k As RegistryKey
                 UsersubKey = "SOFTWARE\ODBC\ODBC.INI\" + cmbDsnList.SelectedItem.ToString
-                k = UserRegKey.CreateSubKey(UsersubKey)
+                k = UserRegKey.OpenSubKey(UsersubKey, False)
 
                 If dr(0)("DSNDATA").ToString.ToUpper(Cl_En).Contains("SQL") And (Not dr(0)("DSNDATA").ToString.ToUpper(Cl_En).Contains("MYSQL")) Then
                     dbType = "SQL"
@@ -402,6 +403,7 @@ Public Class frmDSNConnection
                     lblQuerySample2.Font = New System.Drawing.Font("Tahoma", 7.5!, System.Drawing.FontStyle.Italic)
                     lblQuerySample3.Font = New System.Drawing.Font("Tahoma", 7.5!, System.Drawing.FontStyle.Italic)
                 End If
+                k.Close()
 
             End If
 
@@ -424,11 +426,12 @@ Public Class frmDSNConnection
     ''' again, so none is left registered without stored settings.
     ''' </summary>
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
+        Dim objDB As DBOperation.clsSQLDBOperation = Nothing
         Try
             ' This local connection shadows the objDB used in the constructor and in
             ' deleteLinkedServer, so the cleanup drop runs on that other object and not on this
             ' connection.
-            Dim objDB As New DBOperation.clsSQLDBOperation(connectionStringDBuser)
+            objDB = New DBOperation.clsSQLDBOperation(connectionStringDBuser)
             objDB.OpenConnection()
             dsnName = cmbDsnList.Text.ToString
             servername = txtSqlServerName.Text.Trim.ToString
@@ -653,7 +656,7 @@ Public Class frmDSNConnection
         Finally
             ' Closes the connection only when it is open, since a failure can come before or after
             ' it opens.
-            If objDB.blnConOpen Then
+            If objDB IsNot Nothing AndAlso objDB.blnConOpen Then
                 objDB.closeConnection()
             End If
         End Try
