@@ -254,7 +254,9 @@ Public Class frmDataExportEntry
                     ts.RootFolder.RegisterTaskDefinition(newTaskName, newTaskDef)
                     ' The new task is registered before the old one is deleted. If registration
                     ' throws, the old task stays in place and only the log records the failure.
-                    ts.RootFolder.DeleteTask(oldTaskName, True)
+                    If Not String.Equals(newTaskName, oldTaskName, StringComparison.OrdinalIgnoreCase) Then
+                        ts.RootFolder.DeleteTask(oldTaskName, True)
+                    End If
                 Else
                     GalbeRio.WriteLogServer($"Task '{oldTaskName}' not found.")
                 End If
@@ -320,11 +322,12 @@ Public Class frmDataExportEntry
                 ' removed only if it exists.
                 objExp.DeleteDataExportJob(objExp.JOBID)
 
-                Dim obj As New TaskService()
+                Using obj As New TaskService()
 
-                If obj.GetTask(DataExportJobPrefix & objExp.JOBNAME) IsNot Nothing Then
-                    obj.RootFolder.DeleteTask(DataExportJobPrefix & objExp.JOBNAME, True)
-                End If
+                    If obj.GetTask(DataExportJobPrefix & objExp.JOBNAME) IsNot Nothing Then
+                        obj.RootFolder.DeleteTask(DataExportJobPrefix & objExp.JOBNAME, True)
+                    End If
+                End Using
 
                 objExp.Dispose()
                 Me.DialogResult = System.Windows.Forms.DialogResult.OK
@@ -350,6 +353,7 @@ Public Class frmDataExportEntry
                     If U = "" Then
 
                         XtraMessageBox.Show(Message("SE24"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        btnExportToDataExport.Text = ""
 
                         Exit Sub
                     End If
