@@ -18,10 +18,10 @@ Partial Public Class frmEmailCapture
                 Exit Sub
             Else
                 Try
-                    ' Convert.ToInt16 accepts 1 to 32767 here; text that is not a number or is
-                    ' above 32767 throws, and the Catch shows the same EM3 message as a zero or
-                    ' negative port.
-                    If Convert.ToInt16(txtPort.Text.Trim) <= 0 Then
+                    ' Convert.ToUInt16 accepts 1 to 65535 here; text that is not a number, is
+                    ' negative or is above 65535 throws, and the Catch shows the same EM3 message
+                    ' as a zero port.
+                    If Convert.ToUInt16(txtPort.Text.Trim) <= 0 Then
                         XtraMessageBox.Show(Message("EM3"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Exit Sub
                     End If
@@ -129,6 +129,9 @@ Partial Public Class frmEmailCapture
                     cmbFolder.Properties.Items.Clear()
                     WriteLogServer(ex.ToString)
                     If show_error = True Then MsgBox(imap.LastErrorText.ToString)
+                Finally
+                    imap.Disconnect()
+                    imap.Dispose()
                 End Try
             ElseIf lkpMailServer.EditValue = 2 Then
                 Try
@@ -188,12 +191,13 @@ Partial Public Class frmEmailCapture
     ''' and the caller reads blnOAuth2Connected.
     ''' </summary>
     Private Sub Oauth2Login()
+        Dim oauth2 As Chilkat.OAuth2 = Nothing
+        Dim imap As Chilkat.Imap = Nothing
         Try
             Dim glob As Chilkat.Global
             glob = New Chilkat.Global
             glob.UnlockBundle("CHILKAT_UNLOCK_CODE")
 
-            Dim oauth2 As Chilkat.OAuth2
             oauth2 = New Chilkat.OAuth2
 
             'https://www.chilkatsoft.com/refdoc/vbNetChilkatOAuth2Ref.html
@@ -293,12 +297,11 @@ Partial Public Class frmEmailCapture
             jsonToken.EmitCompact = 0
             strOAuth2Data = jsonToken.Emit()
             ' The flag is set once the token arrives, before the IMAP test. A failed connect or
-            ' login below returns with it still True, and the caller then enables the folder list
-            ' and Next.
+            ' login below clears it again, so the caller does not enable the folder list and
+            ' Next.
             blnOAuth2Connected = True
 
             'Test the imap2 json access token
-            Dim imap As Chilkat.Imap
             imap = New Chilkat.Imap
 
             imap.Ssl = ckbSSL.Checked
@@ -310,6 +313,7 @@ Partial Public Class frmEmailCapture
             Success2 = imap.Connect(txtServer.Text.Trim)
             If (Success2 <> True) Then
                 WriteLogServer(imap.LastErrorText)
+                blnOAuth2Connected = False
                 imap.Disconnect()
                 imap.Dispose()
                 oauth2.Dispose()
@@ -319,6 +323,7 @@ Partial Public Class frmEmailCapture
             Success2 = imap.Login(txtUserName.Text.Trim, jsonToken.StringOf("access_token"))
             If (Success2 <> True) Then
                 WriteLogServer(imap.LastErrorText)
+                blnOAuth2Connected = False
                 imap.Disconnect()
                 imap.Dispose()
                 oauth2.Dispose()
@@ -337,6 +342,10 @@ Partial Public Class frmEmailCapture
             ' items it had.
             If (imap.LastMethodSuccess <> True) Then
                 WriteLogServer(imap.LastErrorText)
+                imap.Logout()
+                imap.Disconnect()
+                imap.Dispose()
+                oauth2.Dispose()
                 Exit Sub
             End If
             cmbFolder.Properties.Items.Clear()
@@ -350,9 +359,14 @@ Partial Public Class frmEmailCapture
             oauth2.Dispose()
 
         Catch ex As Exception
-            ' Errors here are only logged. The caller decides from blnOAuth2Connected, which stays
-            ' at its last value.
+            ' Errors here are logged and any open connection is released. The caller decides from
+            ' blnOAuth2Connected, which stays at its last value.
             WriteLogError(ModMain.LogLocation.Client, ex)
+            If imap IsNot Nothing Then
+                imap.Disconnect()
+                imap.Dispose()
+            End If
+            If oauth2 IsNot Nothing Then oauth2.Dispose()
         End Try
     End Sub
 
@@ -372,7 +386,7 @@ Partial Public Class frmEmailCapture
                 Exit Sub
             Else
                 Try
-                    If Convert.ToInt16(txtPort.Text.Trim) <= 0 Then
+                    If Convert.ToUInt16(txtPort.Text.Trim) <= 0 Then
                         XtraMessageBox.Show(Message("EM3"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Exit Sub
                     End If
@@ -402,7 +416,7 @@ Partial Public Class frmEmailCapture
                 Exit Sub
             End If
             Try
-                ' The interval has the same Int16 limit as the port: 1 to 32767, and anything else
+                ' The interval is limited by Int16 to 1 to 32767, and anything else
                 ' shows EM9.
                 If Convert.ToInt16(btnInterval.Text.Trim) <= 0 Then
                     XtraMessageBox.Show(Message("EM9"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
