@@ -46,9 +46,16 @@ Partial Public Class frmEmailCapture
                                 connWait.Close()
                             End If
                         Catch ex As Exception
-
+                            connWait.Close()
+                            XtraMessageBox.Show(Message("EM22"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                            WriteLogServer(ex.ToString)
+                            imap.Disconnect()
+                            imap.Dispose()
+                            Exit Sub
                         End Try
                     End If
+                    imap.Disconnect()
+                    imap.Dispose()
                     connWait.Close()
                 Else
 
@@ -86,6 +93,8 @@ Partial Public Class frmEmailCapture
                                 ' Clearing the flag is saved as OAUTH2CONNECTED and stops later
                                 ' listing attempts until the user signs in again.
                                 blnOAuth2Connected = False
+                                imap.Disconnect()
+                                imap.Dispose()
                                 connWait.Close()
                                 Exit Sub
                             End If
@@ -94,6 +103,13 @@ Partial Public Class frmEmailCapture
                             ta.UpdateString("access_token", crt.AccessToken)
                             ta.UpdateString("refresh_token", crt.RefreshToken)
                             strOAuth2Data = ta.Emit()
+                            If imap.Login(txtUserName.Text.Trim(), crt.AccessToken) = False Then
+                                WriteLogServer(imap.LastErrorText)
+                                imap.Disconnect()
+                                imap.Dispose()
+                                connWait.Close()
+                                Exit Sub
+                            End If
                         End If
                         WriteLogServer("O365 OAuth authentication is successful.")
 
@@ -103,6 +119,8 @@ Partial Public Class frmEmailCapture
                         ' ListMailboxes reports failure through LastMethodSuccess.
                         If (imap.LastMethodSuccess = False) Then
                             WriteLogServer(imap.LastErrorText)
+                            imap.Disconnect()
+                            imap.Dispose()
                             connWait.Close()
                             Exit Sub
                         End If
@@ -128,6 +146,7 @@ Partial Public Class frmEmailCapture
             End If
 
         Catch ex As Exception
+            If connWait IsNot Nothing Then connWait.Close()
             WriteLogServer(ex.ToString)
             If show_error = True Then
                 MsgBox(ex.ToString)
