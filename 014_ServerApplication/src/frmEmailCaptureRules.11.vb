@@ -212,7 +212,7 @@ Partial Public Class frmEmailCaptureRules
                 ' the last resolved one is appended as typed. A "♠" marks where the ids end. For
                 ' example, "Root\Sub\New" with ids 11 and 22 becomes "11\22♠\New".
                 Dim arrFolderCompare As String() = attachFolderId.Split("\").ToArray
-                Dim arrFolderCompare2 As String() = btnAttachmentBrowse.Text.Split("\").ToArray
+                Dim arrFolderCompare2 As String() = btnAttachmentBrowse.Text.Split("\").Where(Function(seg) Not String.IsNullOrWhiteSpace(seg)).ToArray
                 Dim len As Integer = arrFolderCompare.Count
                 For cf2 = 0 To arrFolderCompare2.Count - 1
                     If cf2 < len Then
