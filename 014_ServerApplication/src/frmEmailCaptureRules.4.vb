@@ -106,8 +106,9 @@ Partial Public Class frmEmailCaptureRules
     End Sub
 
     Private Sub btnAttachmentBrowse_ButtonClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles btnAttachmentBrowse.ButtonClick
+        Dim fBrowsePath As OpenVault.frmOpenvault = Nothing
         Try
-            Dim fBrowsePath As New OpenVault.frmOpenvault(strUserId, "QSEARCH", "", False, "*.msg", "DV", False, OpenVault.frmOpenvault.OpenVaultCallFrom.fromOtherApps)
+            fBrowsePath = New OpenVault.frmOpenvault(strUserId, "QSEARCH", "", False, "*.msg", "DV", False, OpenVault.frmOpenvault.OpenVaultCallFrom.fromOtherApps)
             ' Keeps the folder picker above this window while it is open.
             fBrowsePath.TopMost = True
 
@@ -255,6 +256,10 @@ Partial Public Class frmEmailCaptureRules
             WriteLogServer(ex.ToString)
             If show_error Then
                 MsgBox(ex.ToString)
+            End If
+        Finally
+            If fBrowsePath IsNot Nothing Then
+                fBrowsePath.Dispose()
             End If
         End Try
     End Sub
