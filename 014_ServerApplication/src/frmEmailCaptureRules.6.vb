@@ -48,7 +48,7 @@ Partial Public Class frmEmailCaptureRules
 
                     With COLS
                         'Check record exist in DSDATALIST
-                        If dsEmailData.Tables(0).Select("EMAIL='" & e.CellValue & "'").Count = 0 Then
+                        If dsEmailData.Tables(0).Select("EMAIL='" & Replace(e.CellValue & "", "'", "''") & "'").Count = 0 Then
                             objrow = dsEmailData.Tables(0).NewRow
                             objrow("PID") = -99
                             objrow("EMAIL") = e.CellValue
@@ -134,7 +134,7 @@ Partial Public Class frmEmailCaptureRules
                         .ImmediatePopup = True
                         .AutoHeight = False
                         .CaseSensitiveSearch = False
-                        If dsEmailData.Tables(0).Rows.Count < 7 Then
+                        If dtlookup.Rows.Count < 7 Then
                             .DropDownRows = dtlookup.Rows.Count
                         Else
                             .DropDownRows = 7
