@@ -167,16 +167,16 @@ Partial Public Class frmEmailCaptureRules
                     newPID = 1
                 ElseIf dsrowcount = 0 Then
                     newPID = 11111
-                    ' The duplicate check ignores case and compares against the first column. A
+                    ' The duplicate check ignores case and compares against the second column. A
                     ' match is handled without adding a row.
-                    itmcnt = (From r As DataRow In dtlkup Where r(0).ToString.ToUpper() = e.DisplayValue.ToString.ToUpper() Select r).Count()
+                    itmcnt = (From r As DataRow In dtlkup Where r(1).ToString.ToUpper() = e.DisplayValue.ToString.ToUpper() Select r).Count()
                     If itmcnt > 0 Then
                         e.Handled = True
                         Return
                     End If
                 Else
                     newPID = 11111
-                    itmcnt = (From r As DataRow In dtlkup Where r(0).ToString.ToUpper() = e.DisplayValue.ToString.ToUpper() Select r).Count()
+                    itmcnt = (From r As DataRow In dtlkup Where r(1).ToString.ToUpper() = e.DisplayValue.ToString.ToUpper() Select r).Count()
                     If itmcnt > 0 Then
                         e.Handled = True
                         Return
@@ -239,14 +239,14 @@ Partial Public Class frmEmailCaptureRules
                     newPID = 1
                 ElseIf dsrowcount = 0 Then
                     newPID = 11111
-                    itmcnt = (From r As DataRow In dtlkup Where r(0).ToString.ToUpper() = e.DisplayValue.ToString.ToUpper() Select r).Count()
+                    itmcnt = (From r As DataRow In dtlkup Where r(1).ToString.ToUpper() = e.DisplayValue.ToString.ToUpper() Select r).Count()
                     If itmcnt > 0 Then
                         e.Handled = True
                         Return
                     End If
                 Else
                     newPID = 11111
-                    itmcnt = (From r As DataRow In dtlkup Where r(0).ToString.ToUpper() = e.DisplayValue.ToString.ToUpper() Select r).Count()
+                    itmcnt = (From r As DataRow In dtlkup Where r(1).ToString.ToUpper() = e.DisplayValue.ToString.ToUpper() Select r).Count()
                     If itmcnt > 0 Then
                         e.Handled = True
                         Return
