@@ -205,7 +205,7 @@ Partial Public Class frmEmailCaptureRules
                         ' The message shows only when both tests fail. A segment that starts with
                         ' "<" or ends with ">" is therefore accepted as an earlier dynamic field.
                         If Not FilingLocation.StartsWith("<") And Not FilingLocation.EndsWith(">") Then
-                            XtraMessageBox.Show(Message("EM26"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                            XtraMessageBox.Show(Message("EM28"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
                             Exit Sub
                         End If
 
