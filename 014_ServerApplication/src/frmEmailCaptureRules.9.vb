@@ -109,7 +109,7 @@ Partial Public Class frmEmailCaptureRules
                     End If
                 End If
             Else
-                If String.IsNullOrWhiteSpace(btnAttachmentBrowse.Text) And previousEmailFocus = "btnAttachmentBrowse" Then
+                If String.IsNullOrWhiteSpace(btnAttachmentBrowse.Text) And previousAtchFocus = "btnAttachmentBrowse" Then
                     XtraMessageBox.Show(Message("EM27"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     btnAttachmentBrowse.Select()
                     Return
