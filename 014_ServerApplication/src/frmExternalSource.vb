@@ -2,6 +2,7 @@ Imports System
 Imports System.Windows.Forms
 Imports System.Data
 Imports System.Data.SqlClient
+Imports System.Text.RegularExpressions
 Imports Microsoft.VisualBasic
 Imports Microsoft.Win32
 Imports DevExpress.XtraEditors
@@ -50,8 +51,8 @@ Public Class frmExternalSource
 			If flag = 0 Then
 				For i = 0 To count - 1
 					If array(i) <> "" Then
-						' Keys here are uppercased with Cl_En before comparison. In the Access,
-						' Firebird and Oracle branches "SERVER" must already be uppercase.
+						' Keys here are uppercased with Cl_En before comparison. The Access,
+						' Firebird and Oracle branches compare "SERVER" the same way.
 						If array(i).ToUpper(Cl_En) = "SERVER" Then
 							serverName = array(i + 1)
 						ElseIf array(i).ToUpper(Cl_En) = "USERNAME" Or array(i).ToUpper(Cl_En) = "LASTUSER" Then
@@ -84,7 +85,7 @@ Public Class frmExternalSource
 				ElseIf driver.ToUpper(Cl_En).Contains("ACCESS") Then
 					For i = 0 To count - 1
 						If array(i) <> "" Then
-							If array(i) = "SERVER" Then
+							If array(i).ToUpper(Cl_En) = "SERVER" Then
 								serverName = array(i + 1)
 
 							ElseIf array(i).ToUpper(Cl_En) = "USERNAME" Then
@@ -96,7 +97,7 @@ Public Class frmExternalSource
 				ElseIf driver.ToUpper(Cl_En).Contains("FIREBIRD") Then
 					For i = 0 To count - 1
 						If array(i) <> "" Then
-							If array(i) = "SERVER" Then
+							If array(i).ToUpper(Cl_En) = "SERVER" Then
 								serverName = array(i + 1)
 							ElseIf array(i).ToUpper(Cl_En) = "USERNAME" Then
 								userName = array(i + 1)
@@ -109,7 +110,7 @@ Public Class frmExternalSource
 				ElseIf driver.ToUpper(Cl_En).Contains("ORACLE") Then
 					For i = 0 To count - 1
 						If array(i) <> "" Then
-							If array(i) = "SERVER" Then
+							If array(i).ToUpper(Cl_En) = "SERVER" Then
 								serverName = array(i + 1)
 							ElseIf array(i).ToUpper(Cl_En) = "USERNAME" Then
 								userName = array(i + 1)
@@ -158,10 +159,9 @@ Public Class frmExternalSource
 
 	Private Sub btnTestQuery_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTestQuery.Click
 		Try
-			' The query is trimmed and uppercased before it runs. The validation checks compare
-			' against uppercase text, and literals in the executed query are uppercased too, so
-			' 'abc' runs as 'ABC'.
-			Query = txttestQuery.Text.Trim.ToUpper(Cl_En)
+			' The query is trimmed before it runs. The validation checks compare against an
+			' uppercased copy, so literals in the executed query keep their case.
+			Query = txttestQuery.Text.Trim
 			Dim lscount As Integer
 			' This counts the saved properties that use the current linked server. When the server
 			' name changes, the server is dropped only if this property alone uses it (count 1).
@@ -179,6 +179,18 @@ Public Class frmExternalSource
 					' skips the serverflag = 1 below.
 					If lscount > 0 Then
 						Try
+							If Regex.Split(Query.ToUpper(Cl_En), "\bFROM\b")(0).Contains(",") Then
+								XtraMessageBox.Show(Message("ES6"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+								Return
+							End If
+							If Query.Contains("*") Then
+								XtraMessageBox.Show(Message("ES6"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+								Return
+							End If
+							If Not Query.ToUpper(Cl_En).StartsWith("SELECT") Then
+								XtraMessageBox.Show(Message("ES7"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+								Return
+							End If
 							Dim ds As New DataSet
 							ds = objDB.cmdDataset(Query)
 							gdResult.DataSource = Nothing
@@ -263,11 +275,10 @@ Public Class frmExternalSource
 							XtraMessageBox.Show(Message("ES3"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
 							Return
 						End If
-						' Split("F"c)(0) keeps the text before the first letter F, which is
-						' usually FROM. A comma there means more than one column, so SELECT ID,
-						' NAME FROM T is rejected with ES6. The cut is at the first F anywhere, so
-						' a column name containing F ends the checked part early.
-						If Query.ToUpper(Cl_En).Split("F"c)(0).Contains(",") Then
+						' The split keeps the text before the first FROM keyword. A comma there
+						' means more than one column, so SELECT ID, NAME FROM T is rejected with
+						' ES6.
+						If Regex.Split(Query.ToUpper(Cl_En), "\bFROM\b")(0).Contains(",") Then
 							XtraMessageBox.Show(Message("ES6"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
 							Return
 						End If
@@ -277,7 +288,7 @@ Public Class frmExternalSource
 							XtraMessageBox.Show(Message("ES6"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
 							Return
 						End If
-						If Not Query.StartsWith("SELECT") Then
+						If Not Query.ToUpper(Cl_En).StartsWith("SELECT") Then
 							XtraMessageBox.Show(Message("ES7"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
 							Return
 						End If
@@ -324,7 +335,7 @@ Public Class frmExternalSource
 						XtraMessageBox.Show(Message("ES3"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
 					Else
 
-						If Query.ToUpper(Cl_En).Split("F"c)(0).Contains(",") Then
+						If Regex.Split(Query.ToUpper(Cl_En), "\bFROM\b")(0).Contains(",") Then
 							XtraMessageBox.Show(Message("ES6"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
 							Return 0
 						End If
@@ -332,7 +343,7 @@ Public Class frmExternalSource
 							XtraMessageBox.Show(Message("ES6"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
 							Return 0
 						End If
-						If Not Query.StartsWith("SELECT") Then
+						If Not Query.ToUpper(Cl_En).StartsWith("SELECT") Then
 							XtraMessageBox.Show(Message("ES7"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
 							Return 0
 						End If
