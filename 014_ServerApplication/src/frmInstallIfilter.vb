@@ -117,7 +117,9 @@ Public Class frmInstallIfilter
 
             showPercentage = New DisplayPer(AddressOf changePercentage)
             fileSize = Response.ContentLength
-            Dim fileStream As New FileStream(Path.GetTempPath() + "\PDFFilter64Setup.msi", FileMode.Create)
+            Dim fileStream As FileStream = Nothing
+            Try
+            fileStream = New FileStream(Path.GetTempPath() + "\PDFFilter64Setup.msi", FileMode.Create)
 
             While True
 
@@ -140,6 +142,12 @@ Public Class frmInstallIfilter
             End While
             Response.GetResponseStream().Close()
             fileStream.Close()
+            Finally
+                If fileStream IsNot Nothing Then
+                    fileStream.Close()
+                End If
+                Response.Close()
+            End Try
             Request.Abort()
             Request = Nothing
             Return True
