@@ -80,12 +80,14 @@ Public Class frmLogin
                     Exit Sub
                 End If
             End If
-            Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("UserID", strUserId.Trim())
-            If cbxRemPass.CheckState = CheckState.Checked Then
-                Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("RemPass", "TRUE")
-            Else
-                Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("RemPass", "FALSE")
-            End If
+            Using regKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True)
+                regKey.SetValue("UserID", strUserId.Trim())
+                If cbxRemPass.CheckState = CheckState.Checked Then
+                    regKey.SetValue("RemPass", "TRUE")
+                Else
+                    regKey.SetValue("RemPass", "FALSE")
+                End If
+            End Using
 
             NFR = CBool(objDB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='NFR'", False))
             strConnectMode = 1
