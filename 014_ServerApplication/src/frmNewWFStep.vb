@@ -160,8 +160,10 @@ Public Class frmNewWFStep
             cmbCondition.Properties.DataSource = dtItems
             cmbCondition.Properties.PopulateColumns()
             ' New steps, and steps saved without an index, start at condition 0. All other steps
-            ' use the saved condition.
+            ' use the saved condition when this list offers it, and condition 0 otherwise.
             If OpMode = OpenMode.NewEntry Or (OpMode = OpenMode.EditEntry And objWFSteps.AUTOTRANSINDEXES = "") Then
+                cmbCondition.EditValue = 0
+            ElseIf dtItems.Select("ID = '" & CInt(objWFSteps.AUTOTRANSINDEXCONDITION).ToString & "'").Length = 0 Then
                 cmbCondition.EditValue = 0
             Else
                 cmbCondition.EditValue = CInt(objWFSteps.AUTOTRANSINDEXCONDITION)
