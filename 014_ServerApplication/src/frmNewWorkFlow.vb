@@ -26,7 +26,7 @@ Public Class frmNewWorkFlow
         'This call is required by the designer.
         InitializeComponent()
         'Add any initialization after the InitializeComponent() call.
-        OpMode = opmode
+        Me.OpMode = opmode
         objWF.WFID = WFID
 
         dvAttachInitiator.ConnectionString = connectionString
@@ -615,6 +615,9 @@ Public Class frmNewWorkFlow
                             Exit For
                         End If
                     Next
+                    If Not blnStepTransitionResult Then
+                        Exit For
+                    End If
                     ' Transitions removed from a step are deleted after that step's current
                     ' transitions are saved.
                     For Each delstptranitem As WFStepTransitions In stpitem.DELETEDSTEPTRANSITIONS
@@ -623,15 +626,20 @@ Public Class frmNewWorkFlow
                             Exit For
                         End If
                     Next
-                Next
-
-                'Saving deleted steps
-                For Each delstpitem As WFSteps In objWF.DeletedSteps
-                    blnWFStepResult = CBool(delstpitem.SaveSteps(SaveMode.DeleteEntry, delstpitem))
-                    If Not blnWFStepResult Then
+                    If Not blnStepTransitionResult Then
                         Exit For
                     End If
                 Next
+
+                'Saving deleted steps
+                If blnWFStepResult Then
+                    For Each delstpitem As WFSteps In objWF.DeletedSteps
+                        blnWFStepResult = CBool(delstpitem.SaveSteps(SaveMode.DeleteEntry, delstpitem))
+                        If Not blnWFStepResult Then
+                            Exit For
+                        End If
+                    Next
+                End If
             End If
             If blnreturnvalue And blnWFStepResult And blnStepTransitionResult Then
                 If blnTran And objDB.blnTran Then
