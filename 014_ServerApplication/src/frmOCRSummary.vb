@@ -220,7 +220,7 @@ Public Class frmOCRSummary
             ' Centres a 20-pixel box in the header. A 30x24 header gives offsets of 5 and 2.
             rectGrid.X = rectGrid.X + (rectGrid.Width - 20) / 2
             rectGrid.Y = rectGrid.Y + (rectGrid.Height - 20) / 2
-            chkALL.SetBounds(rectGrid.X, rectGrid.Y, rectGrid.Width, rectGrid.Height)
+            chkALL.SetBounds(rectGrid.X, rectGrid.Y, 20, 20)
             chkALL.Text = "*"
             chkALL.Properties.NullStyle = DevExpress.XtraEditors.Controls.StyleIndeterminate.Unchecked
             ' Adding chkALL to the grid's controls lets it sit over the column header.
