@@ -327,6 +327,13 @@ Partial Public Class frmPropFlnmMapping
                     ' "<<Invoice No>>" becomes "Invoice No", but "A<<Invoice No>>" becomes
                     ' "AInvoice No", which matches no field.
                     strtosearch = strname.Replace("\", "").Replace(">>", "").Replace("<<", "")
+                    ' A date field picked with a suffix such as ": YYYY" is looked up by its name.
+                    For Each strsfx As String In {": Date", ": DD", ": MMM", ": MM", ": YYYY"}
+                        If strtosearch.EndsWith(strsfx) Then
+                            strtosearch = strtosearch.Substring(0, strtosearch.Length - strsfx.Length)
+                            Exit For
+                        End If
+                    Next
                     If strtosearch <> "" Then
                         ' Surrounding the name with "♠" matches a whole part, so "No" does not
                         ' match an entry named "Invoice No".
@@ -394,8 +401,10 @@ Partial Public Class frmPropFlnmMapping
     Private Function Convert_PropID_NAME(strval As String) As String
         Try
             If strval = "" Then Return ""
-            For i As Integer = 0 To ARRPROPLIST.Count - 1
-                Dim afstring() As String = ARRPROPLIST.Item(i).ToString.Split("♠")
+            ' Longer ids are replaced first, so an id that is a prefix of another cannot break it up.
+            Dim arrById As List(Of Object) = ARRPROPLIST.Cast(Of Object).OrderByDescending(Function(o) o.ToString.Split("♠")(0).Length).ToList()
+            For i As Integer = 0 To arrById.Count - 1
+                Dim afstring() As String = arrById(i).ToString.Split("♠")
                 If afstring.Count = 4 Then
                     If afstring(3) = "Date" Then
                         strval = strval.Replace(afstring(0) & ": DD", "<<" & afstring(1) & ": DD>>")
@@ -825,6 +834,7 @@ Partial Public Class frmPropFlnmMapping
         If e.Button.Kind = DevExpress.XtraEditors.Controls.ButtonPredefines.Ellipsis Then
             Try
 
+                frmOpVault.Dispose()
                 frmOpVault = New frmOpenvault(strUserId, "SCAN", "", False, "*.msg", "DV", False, frmOpenvault.OpenVaultCallFrom.PROPMAPPING)
                 If frmOpVault.ShowDialog = Windows.Forms.DialogResult.OK Then
                     Dim strid As String = frmOpVault.arrIDPath(0)
@@ -838,8 +848,8 @@ Partial Public Class frmPropFlnmMapping
                     btnBaseLocation.Text = strname
                     btnBaseLocation.ToolTip = strname
                     btnBaseLocation.Tag = strid
-                    frmOpVault.Dispose()
                 End If
+                frmOpVault.Dispose()
             Catch ex As Exception
                 GalbeRio.ModMain.WriteLogServer(ex.ToString)
                 If GalbeRio.ModMain.show_error Then MsgBox(ex.ToString)
