@@ -9,7 +9,7 @@ Public Class frmPurgeFiles
             Dim PurgeFile As Integer = cmbPurgeBy.SelectedIndex
             ' Month comes first whatever the user's culture, and the same string feeds both the
             ' confirmation text and the query, so both show the same date.
-            Dim strDate As String = Format(dtEditFile.DateTime, "MM/dd/yyyy")
+            Dim strDate As String = dtEditFile.DateTime.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
             Dim result As DialogResult
             ' Index 0 compares the created date and index 1 the last-modified date, and each has
             ' its own message key.
@@ -102,6 +102,7 @@ Public Class frmPurgeFiles
             End If
             objDB.storeProcedureNonQuery("PERMANENT_DELETEFILEFOLDER", arrParam, arrValue, arrParamDirection, arrOutValue, arrParamType, arrParamSize)
             If tran = True Then objDB.CommitTran()
+            Return True
         Catch ex As Exception
             WriteLogServer(ex.ToString)
             If tran = True And objDB.blnTran = True Then
