@@ -635,7 +635,7 @@ Partial Public Class frmServer
     ''' </summary>
     Private Function chkBackupWarning() As Boolean
         Try
-            Dim st As New Microsoft.Win32.TaskScheduler.TaskService
+            Using st As New Microsoft.Win32.TaskScheduler.TaskService
             Dim T As Microsoft.Win32.TaskScheduler.Task
             Dim T1 As Microsoft.Win32.TaskScheduler.Task
             T = st.GetTask("MelranexSB Incremental Backup")
@@ -645,6 +645,7 @@ Partial Public Class frmServer
             Else
                 chkBackupWarning = True
             End If
+            End Using
         Catch ex As Exception
             WriteLogServer(ex.ToString)
             If Show_Error Then MessageBox.Show(ex.ToString)
@@ -703,7 +704,7 @@ Partial Public Class frmServer
                     ' stored, not cut to a folder.
                     txtBackupSchLoc.Text = strSchFullPath
                 End If
-                Dim ts As New Microsoft.Win32.TaskScheduler.TaskService
+                Using ts As New Microsoft.Win32.TaskScheduler.TaskService
                 Dim t As Microsoft.Win32.TaskScheduler.Task
                 Dim t1 As Microsoft.Win32.TaskScheduler.Task
                 ' Task lookup is by exact name; a backup task registered under any other name is
@@ -748,6 +749,7 @@ Partial Public Class frmServer
                     brnIncBackup.Visible = True
                     lblIncrBackup.ToolTip = ""
                 End If
+                End Using
         Catch ex As Exception
             WriteLogServer(ex.ToString)
             If Show_Error Then MessageBox.Show(ex.ToString)
