@@ -358,6 +358,8 @@ Partial Public Class frmServer
                 Catch ex As Exception
                     WriteLogServer(ex.ToString())
                     If Show_Error Then MessageBox.Show(ex.ToString())
+                    createsafepoint(False)
+                    Start_Service(Service.All)
                     Return False
                 End Try
             End If
@@ -366,8 +368,8 @@ Partial Public Class frmServer
                     Stop_Service(Service.SQL_Server, False)
                     If IO.Directory.Exists(strdocslocation_drive & safepoint_foldername) Then
                         ' Stops and returns False if the current data cannot be deleted,
-                        ' leaving the safe point untouched. SQL Server is then left stopped.
-                        If IO.Directory.Exists(strDocsLocation) Then If Not DeleteFolder(strDocsLocation) Then Return False
+                        ' leaving the safe point untouched. SQL Server is then restarted.
+                        If IO.Directory.Exists(strDocsLocation) Then If Not DeleteFolder(strDocsLocation) Then Start_Service(Service.SQL_Server) : Return False
                         My.Computer.FileSystem.RenameDirectory(strdocslocation_drive & safepoint_foldername, "DVSB Data")
                     End If
                     Start_Service(Service.SQL_Server)
@@ -428,10 +430,13 @@ Partial Public Class frmServer
                 Exit Sub
             End If
 
+            Cmd.Dispose()
             Cmd = New SqlClient.SqlCommand
             ' RebuildLog lets the attach create a new log when the listed ldf cannot be used.
             srv.AttachDatabase(DBName, enddrivecol, AttachOptions.RebuildLog)
             If status.ToUpper(Cl_En) = "RECOLLATION" Then WriteLogServer("MELRANEX DATABASE ATTACHED SUCCESSFULLY AFTER CHANGE THE COLLATION")
+            Cmd.Dispose()
+            enddrivecon.Dispose()
 
         Catch ex As Exception
             enddrivecon.Dispose()
