@@ -477,11 +477,13 @@ Partial Public Class frmServer
                 ' strdocs and the method leaves. Those paths never write DocsLocation to the
                 ' registry.
                 If blnDBExists = False Then
-                    ' Attach errors are swallowed so that the services are still started
+                    ' Attach errors are logged here so that the services are still started
                     ' afterwards.
                     Try
                         Docsdbattach(strdocs)
                     Catch ex As Exception
+                        WriteLogServer(ex.ToString)
+                        If GalbeRio.ModMain.show_error Then MessageBox.Show(ex.ToString)
                     End Try
                     Start_Service(Service.All)
                     If connWait IsNot Nothing Then connWait.Dispose()
@@ -492,6 +494,8 @@ Partial Public Class frmServer
                         Try
                             Docsdbattach(strdocs)
                         Catch ex As Exception
+                            WriteLogServer(ex.ToString)
+                            If GalbeRio.ModMain.show_error Then MessageBox.Show(ex.ToString)
                         End Try
                         Start_Service(Service.All)
                         If connWait IsNot Nothing Then connWait.Dispose()
