@@ -68,7 +68,9 @@ Partial Public Class frmServer
             Dim strversion, strTitle, strRegName, strCompName As String
             ' OpenSubKey returns Nothing when the key is absent. The resulting exception is caught
             ' by the outer Try, and every later step of the load is skipped.
-            strversion = CStr(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("Version"))
+            Using objKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server")
+                strversion = CStr(objKey.GetValue("Version"))
+            End Using
             If blnUltimate Then
                 strTitle = "Melranex Ultimate Edition"
             ElseIf blnEnterpriseEdition Then
@@ -77,10 +79,11 @@ Partial Public Class frmServer
                 strTitle = "Melranex Small Business Edition"
             End If
             Try
-                Dim ObjReg = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Melranex\Server")
-                ' The window handle is stored under the current user's key. Any failure here is
-                ' ignored so the load can continue.
-                ObjReg.SetValue("DVHandle", Me.Handle)
+                Using ObjReg = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Melranex\Server")
+                    ' The window handle is stored under the current user's key. Any failure here is
+                    ' ignored so the load can continue.
+                    ObjReg.SetValue("DVHandle", Me.Handle)
+                End Using
             Catch ex As Exception
             End Try
 
@@ -89,7 +92,9 @@ Partial Public Class frmServer
             lblAbout.Text = String.Format(My.Resources.frmServer_lblAbout_Text, strTitle, strversion, vbNewLine & vbNewLine, vbNewLine & vbNewLine, vbNewLine & vbNewLine)
 
 
-            strRegName = CStr(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("DVSBREG"))
+            Using objKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server")
+                strRegName = CStr(objKey.GetValue("DVSBREG"))
+            End Using
             ' Cleared so that a value left over from earlier code cannot decide the check below.
             blnDecrypt = False
             strCompName = If(Not strRegName = "", DecryptString(strRegName, "", False), "")
@@ -163,7 +168,11 @@ Partial Public Class frmServer
             Else
                 ' A bkWarning value of False turns the backup warning off. Otherwise the link is
                 ' hidden only when chkBackupWarning returns True.
-                If Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("bkWarning") = False Then
+                Dim objBkWarning As Object
+                Using objKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server")
+                    objBkWarning = objKey.GetValue("bkWarning")
+                End Using
+                If objBkWarning = False Then
                     hypLnkBackupWarning.Visible = False
                 Else
                     If chkBackupWarning() = True Then
