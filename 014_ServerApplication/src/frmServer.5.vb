@@ -39,6 +39,7 @@ Partial Public Class frmServer
 
             If ceOCRVer.Checked Then
                 registrykey.SetValue("OCRVerNot", True)
+                registrykey.Close()
                 If (XtraMessageBox.Show(Message("OCR1"), strDVTitleLongServer, MessageBoxButtons.YesNo, _
                                                MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes) Then
                     Dim frm As New frmWarningForm
@@ -51,9 +52,11 @@ Partial Public Class frmServer
                 End If
 
             ElseIf ceOCRVer.Checked = False Then
+                registrykey.Close()
                 rgkey = Registry.LocalMachine
                 registrykey = rgkey.OpenSubKey("Software\Melranex\DVSB\Server", True)
                 registrykey.SetValue("OCRVerNot", False)
+                registrykey.Close()
             End If
 
         Catch ecc As Exception
@@ -80,12 +83,14 @@ Partial Public Class frmServer
                     Dim registrykey As RegistryKey
                     registrykey = rgkey.OpenSubKey("Software\Melranex\DVSB\Server", True)
                     registrykey.SetValue("OCRRunMode", "1")
+                    registrykey.Close()
                 Case 1
                     Dim rgkey As RegistryKey
                     rgkey = Registry.LocalMachine
                     Dim registrykey As RegistryKey
                     registrykey = rgkey.OpenSubKey("Software\Melranex\DVSB\Server", True)
                     registrykey.SetValue("OCRRunMode", "2")
+                    registrykey.Close()
 
                 Case 2
                     Dim rgkey As RegistryKey
@@ -93,6 +98,7 @@ Partial Public Class frmServer
                     Dim registrykey As RegistryKey
                     registrykey = rgkey.OpenSubKey("Software\Melranex\DVSB\Server", True)
                     registrykey.SetValue("OCRRunMode", "3")
+                    registrykey.Close()
 
             End Select
         Catch ex As Exception
@@ -171,16 +177,16 @@ Partial Public Class frmServer
                 OCRStatus.ForeColor = Color.Green
             End If
 
-            If Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRService") = False Then
+            If ReadServerValue("OCRService", True) = False Then
                 rgOCRService.SelectedIndex = 1
-            ElseIf Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRService") = True Then
+            ElseIf ReadServerValue("OCRService", True) = True Then
                 rgOCRService.SelectedIndex = 0
             End If
 
             ' Locked for the same reason, so loading does not run the ceOCRPDF change handler.
             ceOCRPDF.Properties.LockEvents()
             Try
-                ceOCRPDF.Checked = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRPDFImports")
+                ceOCRPDF.Checked = ReadServerValue("OCRPDFImports", True)
             Catch ex As Exception
                 'Just handle the exception in case not getting value from registry
             End Try
@@ -191,7 +197,7 @@ Partial Public Class frmServer
             ' OCRVERDELETE.
             ceOCRVer.Properties.LockEvents()
             Try
-                ceOCRVer.Checked = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRVerNot")
+                ceOCRVer.Checked = ReadServerValue("OCRVerNot", True)
             Catch ex As Exception
                 'Just handle the exception in case not getting value from registry
             End Try
@@ -254,13 +260,13 @@ Partial Public Class frmServer
             hleNotmarkedOCR.Location = New Point(lblNotmarkedOCR.Location.X + lblNotmarkedOCR.Width + 10, lblNotmarkedOCR.Location.Y - 3)
             hleTextBase.Location = New Point(lblTextBasedPDF.Location.X + lblTextBasedPDF.Width + 10, lblTextBasedPDF.Location.Y - 3)
 
-            If Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRRunMode") = 1 Then
+            If ReadServerValue("OCRRunMode", True) = 1 Then
                 rgOCRProcess.SelectedIndex = 0
-            ElseIf Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRRunMode") = 2 Then
+            ElseIf ReadServerValue("OCRRunMode", True) = 2 Then
                 ' Times are stored as "HH:mm". Characters 0-1 are the hour and 3-4 the minute, so
                 ' "08:30" gives 8 and 30. Any other format throws and is logged.
-                Dim startTime As String = CStr(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRStart"))
-                Dim endTime As String = CStr(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCREnd"))
+                Dim startTime As String = CStr(ReadServerValue("OCRStart", True))
+                Dim endTime As String = CStr(ReadServerValue("OCREnd", True))
 
                 ' teTo holds OCRStart and teFrom holds OCREnd, matching their change handlers.
                 ' These assignments are not event-locked, so the handlers fire, write the same
@@ -268,11 +274,11 @@ Partial Public Class frmServer
                 teTo.EditValue = New DateTime(Now.Year, Now.Month, Now.Day, CInt(startTime.Substring(0, 2)), CInt(startTime.Substring(3, 2)), 0, DateTimeKind.Local)
                 teFrom.EditValue = New DateTime(Now.Year, Now.Month, Now.Day, CInt(endTime.Substring(0, 2)), CInt(endTime.Substring(3, 2)), 0, DateTimeKind.Local)
                 rgOCRProcess.SelectedIndex = 1
-            ElseIf Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRRunMode") = 3 Then
-                spCPU.EditValue = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRCPU")
+            ElseIf ReadServerValue("OCRRunMode", True) = 3 Then
+                spCPU.EditValue = ReadServerValue("OCRCPU", True)
                 rgOCRProcess.SelectedIndex = 2
             End If
-            chkTifftoPdf.Checked = Convert.ToBoolean(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("TifftoPdf"))
+            chkTifftoPdf.Checked = Convert.ToBoolean(ReadServerValue("TifftoPdf", True))
         Catch ex As Exception
             WriteLogServer(ex.ToString)
             If Show_Error = True Then
@@ -280,6 +286,12 @@ Partial Public Class frmServer
             End If
         End Try
     End Sub
+
+    Private Function ReadServerValue(ByVal valueName As String, ByVal writable As Boolean) As Object
+        Using key As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", writable)
+            Return key.GetValue(valueName)
+        End Using
+    End Function
 
     Private Sub teTo_EditValueChanged(sender As System.Object, e As System.EventArgs) Handles teTo.EditValueChanged
         ' Editing a time selects the scheduled option. Through SelectedIndexChanged, that also
@@ -295,6 +307,7 @@ Partial Public Class frmServer
             Dim registrykey As RegistryKey
             registrykey = rgkey.OpenSubKey("Software\Melranex\DVSB\Server", True)
             registrykey.SetValue("OCRStart", Format(teTo.EditValue, "HH:mm"))
+            registrykey.Close()
 
         End If
 
@@ -310,6 +323,7 @@ Partial Public Class frmServer
             Dim registrykey As RegistryKey
             registrykey = rgkey.OpenSubKey("Software\Melranex\DVSB\Server", True)
             registrykey.SetValue("OCREnd", Format(teFrom.EditValue, "HH:mm"))
+            registrykey.Close()
 
         End If
     End Sub
@@ -327,13 +341,16 @@ Partial Public Class frmServer
         Dim registrykey As RegistryKey
         registrykey = rgkey.OpenSubKey("Software\Melranex\DVSB\Server", True)
         registrykey.SetValue("OCRCPU", spCPU.EditValue)
+        registrykey.Close()
 
     End Sub
 
     ''' <summary>OCR tab options, stored where Display_OCR and the OCR service read them.</summary>
     Private Sub ceOCRPDF_CheckStateChanged(sender As Object, e As EventArgs) Handles ceOCRPDF.CheckStateChanged
         Try
-            Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("OCRPDFImports", ceOCRPDF.Checked)
+            Using key As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True)
+                key.SetValue("OCRPDFImports", ceOCRPDF.Checked)
+            End Using
             Display_OCR()
         Catch ex As Exception
             WriteLogServer(ex.ToString)
@@ -343,7 +360,9 @@ Partial Public Class frmServer
 
     Private Sub chkTifftoPdf_CheckedChanged(sender As Object, e As EventArgs) Handles chkTifftoPdf.CheckedChanged
         Try
-            Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("TifftoPdf", chkTifftoPdf.Checked.ToString)
+            Using key As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True)
+                key.SetValue("TifftoPdf", chkTifftoPdf.Checked.ToString)
+            End Using
         Catch ex As Exception
             WriteLogServer(ex.ToString)
             If Show_Error = True Then MessageBox.Show(ex.ToString)
