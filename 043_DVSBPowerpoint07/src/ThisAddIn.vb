@@ -375,6 +375,7 @@ IRibbonExtensibility
             ' gone after Close.
             blnCheckinClose = True
             Application.ActivePresentation.Close()
+            blnCheckinClose = False
             Call DVImport.MainModule.Main(New String(0) {})
             Dim objclsIPC As New DVImport.clsIPC
             objclsIPC.MessageParse("ADUC?" & strNewPath & "?" & strchkedOutPath & "?MELRANEX_TO_POWERPOINT")
@@ -399,7 +400,7 @@ IRibbonExtensibility
 
             ' The "SN" mode goes in the save message's fourth field. The close prompt uses "SV"
             ' there.
-            SavetoMelranex("SN")
+            Return SavetoMelranex("SN")
 
         Catch ex As Exception
             WriteLog(ex.ToString)
