@@ -29,7 +29,7 @@ Public Class clsReceiveIPC : Inherits NativeWindow : Implements IDisposable
     End Structure
     Public Sub Dispose() Implements IDisposable.Dispose
         If Not Me.Handle.Equals(IntPtr.Zero) Then
-            Me.ReleaseHandle()
+            Me.DestroyHandle()
         End If
     End Sub
 
@@ -55,7 +55,7 @@ Public Class clsReceiveIPC : Inherits NativeWindow : Implements IDisposable
                             Globals.ThisAddin.Application.Presentations(pp.Name).SaveAs(arrMessage(2).ToString)
                         End If
 
-                        AddHashTableData(ArrCheckOutDocument, GalbeRio.ModMain.RemovePeriodFromFolderName(arrMessage(2).ToString), arrMessage(3))
+                        If arrMessage(2) <> "" Then AddHashTableData(ArrCheckOutDocument, GalbeRio.ModMain.RemovePeriodFromFolderName(arrMessage(2).ToString), arrMessage(3))
                         IsbtnSave_enabled = False
                         IsbtnCheckin_enabled = True
                         IsbtnCheckout_enabled = False
