@@ -149,6 +149,35 @@ Public Class OutlookAddInTests
         End Try
     End Sub
 
+    ' The ignore list's Delete for a user who is no administrator: another user's shared entry stays, as Edit refuses it;
+    ' the user's own entry goes.
+    <Fact>
+    Public Sub IgnoreListDeleteKeepsAnotherUsersSharedEntry()
+        Dim admin As Boolean = MainModule.blnIsAdmin
+        SqlServerFixture.Scalar("INSERT INTO OUTLOOK_IGNORELIST (USERID,EMAILNAME,EMAILID,VISIBILITY) VALUES ('UR0002','Shared','shared.example',0),('UR0001','Mine','mine.example',1)")
+        MainModule.blnIsAdmin = False
+        Try
+            Using bx As New Boxes(DialogResult.Yes)
+                bx.On(Of frmIgnoreList)(Sub(l)
+                                            Dim gv As DevExpress.XtraGrid.Views.Grid.GridView = CType(Boxes.Find(Of DevExpress.XtraGrid.GridControl)(l, "gdIgnoreList").MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+                                            For Each id As String In {"shared.example", "mine.example"}
+                                                gv.FocusedRowHandle = Enumerable.Range(0, gv.RowCount).First(Function(h) CStr(gv.GetRowCellValue(h, "EMAILID")) = id)
+                                                Boxes.Find(Of DevExpress.XtraEditors.SimpleButton)(l, "btnDelete").PerformClick()
+                                            Next
+                                            l.Close()
+                                        End Sub)
+                Using f As New frmIgnoreList
+                    f.ShowDialog()
+                End Using
+            End Using
+            Assert.Equal(1, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM OUTLOOK_IGNORELIST WHERE EMAILID='shared.example'")))
+            Assert.Equal(0, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM OUTLOOK_IGNORELIST WHERE EMAILID='mine.example'")))
+        Finally
+            MainModule.blnIsAdmin = admin
+            SqlServerFixture.Scalar("DELETE FROM OUTLOOK_IGNORELIST")
+        End Try
+    End Sub
+
     ' The attachment types of the options: an attachment of another type is not saved.
     <Fact>
     Public Sub AttachmentOfAnotherTypeIsNotSaved()
