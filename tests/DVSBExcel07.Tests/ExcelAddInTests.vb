@@ -22,6 +22,18 @@ Public Class ExcelAddInTests
         app.ActiveWorkbook.Close()
     End Sub
 
+    ' A new workbook (no path yet) opened leaves the host's events on: a workbook opened after it still sets the ribbon.
+    <Fact>
+    Public Sub NewWorkbookLeavesTheEventsOn()
+        Dim m As Type = GetType(DVSBExcel07.ThisAddIn).Assembly.GetType("DVSBExcel07.ModMain")
+        app.Workbooks.Add()
+        m.GetProperty("IsbtnSave_enabled").SetValue(Nothing, False)
+        Dim p As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".xlsx")
+        File.WriteAllText(p, "book")
+        app.Workbooks.Open(p)
+        Assert.True(CBool(m.GetProperty("IsbtnSave_enabled").GetValue(Nothing)))
+    End Sub
+
     Protected Overrides Sub StartHost()
         app = New Excel.Application
         addin = AddInHost.Load(Of DVSBExcel07.ThisAddIn)(app)
