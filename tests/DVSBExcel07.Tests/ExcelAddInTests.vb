@@ -34,6 +34,23 @@ Public Class ExcelAddInTests
         Assert.True(CBool(m.GetProperty("IsbtnSave_enabled").GetValue(Nothing)))
     End Sub
 
+    ' Undo check out of one workbook, then another checked-out workbook closed in Excel: the close checks its copy in.
+    <Fact>
+    Public Sub CloseAfterAnUndoCheckOutChecksTheCopyIn()
+        Dim undone As String = SaveFile("notice.xlsx", "notice v1")
+        ActiveFile.Close()
+        Dim id As String = SaveFile("report.xlsx", "report v1")
+        ActiveFile.Close()
+        CheckOut(undone, "notice.xlsx")
+        ribbon.Click("btnUndochkout")
+        CheckOut(id, "report.xlsx")
+        File.WriteAllText(CStr(ActiveFile.FullName), "report v2")
+        ActiveFile.Close()
+        Assert.Equal("report v2", Content(id))
+        Assert.False(CBool(SqlServerFixture.Scalar("SELECT CHECKOUTFLG FROM CONTAINER WHERE FILEID=@p0", id)))
+        SqlServerFixture.Scalar("DELETE FROM CONTAINER; DELETE FROM FILEVERSION")
+    End Sub
+
     Protected Overrides Sub StartHost()
         app = New Excel.Application
         addin = AddInHost.Load(Of DVSBExcel07.ThisAddIn)(app)

@@ -34,19 +34,19 @@ Public MustInherit Class OfficeAddInTests
         Return p
     End Function
 
-    Private Shared Function Content(ByVal id As String) As String
+    Protected Shared Function Content(ByVal id As String) As String
         Return Text.Encoding.UTF8.GetString(CType(SqlServerFixture.Scalar("SELECT DOCUMENT FROM CONTAINER WHERE FILEID=@p0", id), Byte()))
     End Function
 
     ' Save to Melranex on the open file: 009's import dialog files it into the folder picked.
-    Private Function SaveFile(ByVal name As String, ByVal text As String) As String
+    Protected Function SaveFile(ByVal name As String, ByVal text As String) As String
         Files.Open(NewFile(name, text))
         ImportDialog.Import(Sub() ribbon.Click("btnSaveAsDV"), Nothing)
         Return CStr(SqlServerFixture.Scalar("SELECT FILEID FROM CONTAINER WHERE FILENAME=@p0", name))
     End Function
 
     ' Check out: the document picked in the repository dialog is checked out and opened in the host.
-    Private Function CheckOut(ByVal id As String, ByVal name As String) As List(Of String)
+    Protected Function CheckOut(ByVal id As String, ByVal name As String) As List(Of String)
         Using bx As New Boxes
             bx.On(Of OpenVault.frmOpenvault)(Sub(ov) VaultUser.Pick(ov, "Main", "Documents", name))
             ribbon.Click("btnCheckout")
