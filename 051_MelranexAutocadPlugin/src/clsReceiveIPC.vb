@@ -20,7 +20,7 @@ Public Class clsReceiveIPC
                             IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(arrMessage(2)))
                             Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.SaveAs(arrMessage(2).ToString(), True, Autodesk.AutoCAD.DatabaseServices.DwgVersion.AC1027, Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.SecurityParameters)
                             End If
-                            AddHashTableData(ArrCheckOutDocument, arrMessage(2).ToString, arrMessage(3))
+                            If arrMessage(2) <> "" Then AddHashTableData(ArrCheckOutDocument, arrMessage(2).ToString, arrMessage(3))
                             btnSave.IsEnabled = False
                             btnCheckin.IsEnabled = True
                             btnundoCheckout.IsEnabled = True
