@@ -77,6 +77,19 @@ Public Class OutlookAddInTests
         SqlServerFixture.Scalar("DELETE FROM CONTAINER")
     End Sub
 
+    ' Save Mail in a read window files the mail open there, once, whatever the explorer has selected (here nothing).
+    <Fact>
+    Public Sub SaveMailInAReadWindowFilesTheOpenMail()
+        Dim m As Outlook.MailItem = Mail("ann@example.com", "Minutes of May")
+        app.Display(m)
+        Dim sel As Outlook.Selection = app.ActiveExplorer().Selection
+        sel.GetType().GetMethod("Set", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(sel, {New Object() {}})
+        Assert.True(ImportDialog.Import(Sub() AddInHost.LoadRibbon(addin, "Microsoft.Outlook.Mail.Read").Click("BtnSaveMail"), Nothing))
+        Assert.Equal(1, CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM CONTAINER")))
+        Assert.NotNull(Document("Minutes of May.msg"))
+        SqlServerFixture.Scalar("DELETE FROM CONTAINER")
+    End Sub
+
     <Fact>
     Public Sub SaveAttachmentFilesTheMailsAttachment()
         Mail("ann@example.com", "Figures")
