@@ -440,10 +440,10 @@ Partial Public Class frmScanJobs
             Else
                 ' Rows.Find needs a primary key on dtscanSetting. The old row is removed and
                 ' committed before the rebuilt row is added, so the key is never held twice.
+                objdb.storeProcedureNonQuery("UPDATESCANSETTING", ArrScanSettinf, Arrayval)
                 dtscanSetting.Rows.Remove(dtscanSetting.Rows.Find(dr(0)))
                 dtscanSetting.AcceptChanges()
                 dtscanSetting.Rows.Add(dr)
-                objdb.storeProcedureNonQuery("UPDATESCANSETTING", ArrScanSettinf, Arrayval)
                 drLkpup = dtscanSetting.Rows.Find(dr(0))
                 lkpscanjobs.Visible = True
                 lkpscanjobs.EditValue = scanid
