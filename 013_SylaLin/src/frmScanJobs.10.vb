@@ -203,7 +203,7 @@ Partial Public Class frmScanJobs
                     chkduplex.Checked = False
                 End If
                 If dr1("FILLING_MANUAL") Then
-                    If dr1("DEF_FILE_NAME") <> "-1" Then
+                    If dr1("DEF_FILE_NAME") <> "-1" AndAlso dr1("DEF_FILE_NAME") <> "0" Then
                         ChkAutoFile.Checked = True
                         ' DEF_FILE_NAME holds four fields separated by "<": the prefix index, the
                         ' free text, the suffix index and the date format index. An unset index is
@@ -232,6 +232,10 @@ Partial Public Class frmScanJobs
                         End If
 
                         strDefFileNm = dr1("DEF_FILE_NAME")
+                    ElseIf dr1("DEF_FILE_NAME") = "0" Then
+                        ChkAutoFile.Checked = True
+                        strDefFileNm = ""
+                        lblFlNmPreview.Text = "Document-1, Document-2, Document-3 ..."
                     Else
                         ChkAutoFile.Checked = False
                         strDefFileNm = ""
@@ -263,7 +267,7 @@ Partial Public Class frmScanJobs
                         iflnmcntr = dr1("FILE_NAME_COUNTER")
 
                         spnAutoIncr.EditValue = iflnmcntr
-                        settextpreview()
+                        If dr1("DEF_FILE_NAME") = "0" Then lblFlNmPreview.Text = "Document-1, Document-2, Document-3 ..." Else settextpreview()
                     Else
                         iflnmcntr = 1
                     End If
