@@ -301,7 +301,7 @@ Partial Public Class frmScanJobs
                     spnAutoIncr.EditValue = iflnmcntr
                     ' The preview is built after the counter is set so it shows the stored start
                     ' number.
-                    settextpreview()
+                    If drw.Item("DEF_FILE_NAME") = "0" Then lblFlNmPreview.Text = "Document-1, Document-2, Document-3 ..." Else settextpreview()
                 Else
                     iflnmcntr = 1
                 End If
