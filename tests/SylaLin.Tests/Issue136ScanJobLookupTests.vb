@@ -54,4 +54,17 @@ Public Class Issue136ScanJobLookupTests
             End Sub)
         Assert.Equal({True, False}, skips.ToArray)
     End Sub
+
+    ' A job named by the default naming ("0", Document-1, Document-2 ...) with a counter: the list shows it with
+    ' automatic naming on and its Document-n preview.
+    <Fact>
+    Public Sub AJobWithTheDefaultNamingShowsTheDocumentPreview()
+        Dim shown As String = Nothing
+        Run({"SC000363|A4 default names|SCANNER|-1|0"},
+            Sub(d)
+                C(Of DevExpress.XtraEditors.LookUpEdit)(d, "lkpscanjobs").EditValue = "SC000363"
+                shown = C(Of DevExpress.XtraEditors.CheckEdit)(d, "ChkAutoFile").Checked & "|" & C(Of Control)(d, "lblFlNmPreview").Text
+            End Sub)
+        Assert.Equal("True|Document-1, Document-2, Document-3 ...", shown)
+    End Sub
 End Class
