@@ -176,9 +176,8 @@ Partial Public Class frmgdpict_scanner
             End If
 
             trvtop.StateImageList = imglstMain
-            ' The count is taken before any database icons are added. Each database icon's combo
-            ' index is this count plus its row number; with 1 built-in image, row 0 gets index 1.
-            Dim imgcount As Integer = imglstMain.Images.Count
+            ' Each database icon's combo index is the index its image gets in imglstMain, so a
+            ' skipped row shifts none of the icons after it.
             DefaultIconCount = imglstMain.Images.Count 'here it will be 1
 
             iconCombo.SmallImages = imglstMain
@@ -212,7 +211,7 @@ Partial Public Class frmgdpict_scanner
                         Dim b As Byte() = CType(ds.Tables(0).Rows(ind).Item("ICON"), Byte())
                         mstr = New MemoryStream(b)
                         imglstMain.Images.Add(Image.FromStream(mstr))
-                        iconCombo.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem("", imgcount + ind, imgcount + ind)})
+                        iconCombo.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem("", imglstMain.Images.Count - 1, imglstMain.Images.Count - 1)})
                         IconArrayMain.Add("AUM" & ds.Tables(0).Rows(ind).Item("ICONID"))
                     Catch ex As Exception
                         WriteLog(ex.ToString)
@@ -249,10 +248,10 @@ Partial Public Class frmgdpict_scanner
 
             ' If the configured temp folder cannot be used, this switches to the profile Temp
             ' folder and saves that as the new TEMPFOLDER setting.
-            strScanFolderName = System.Environment.GetFolderPath(Environment.SpecialFolder.UserProfile) & "\Temp\Melranex\Scanner"
+            strScanFolderName = System.Environment.GetFolderPath(Environment.SpecialFolder.UserProfile) & "\Temp\Melranex\Scanner\"
 
             Directory.CreateDirectory(strScanFolderName)
-            objUserDefaults.SetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.TEMPFOLDER, System.Environment.GetFolderPath(Environment.SpecialFolder.UserProfile) & "\Temp")
+            objUserDefaults.SetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.TEMPFOLDER, System.Environment.GetFolderPath(Environment.SpecialFolder.UserProfile) & "\Temp\")
             WriteLogError(LogLocation.UserActivities, ex)
         End Try
         ' This is a separate Try, so the ADR folder is still prepared even when the scanner folder
