@@ -1128,6 +1128,7 @@ Partial Public Class frmgdpict_scanner
                         If strpropid(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
                             strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Remove(strpropid(0).Item("NAME").ToString.Length - getExtension().Length).Replace("♠", "")
                         End If
+                        strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Replace("♠", "")
 
 
                         strmasteridtemp(0).Item("DOCNAME") = strpropid(0).Item("NAME").ToString.Replace("♠", "")
