@@ -107,7 +107,7 @@ Partial Public Class frmOpenvault : Inherits DevExpress.XtraEditors.XtraForm
                         img = Image.FromStream(ms)
                         imgMainList.Images.Add(img)
                         glyphimgcol.Images.Add(img)
-                        iconCombo.Items.AddRange(New ImageComboBoxItem() {New ImageComboBoxItem("", i + 1 + j, i + 1 + j)})
+                        iconCombo.Items.AddRange(New ImageComboBoxItem() {New ImageComboBoxItem("", imgMainList.Images.Count - 1, imgMainList.Images.Count - 1)})
                         IconArrayMain.Add("AUM" & dtsdrivers.Tables(0).Rows(j).Item("ICONID"))
                     Catch ex As Exception
                         WriteLog(ex.ToString) : If show_error = True Then MessageBox.Show(ex.ToString)
