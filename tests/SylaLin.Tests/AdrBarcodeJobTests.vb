@@ -188,4 +188,35 @@ Public Class AdrBarcodeJobTests
         Assert.Equal("Customer=Barcode1", shown)
         Assert.Equal("ACME-42|1:PR0001=ACME-42", value)
     End Sub
+
+    ' A job separating by patch code that reads QR Code and Data Matrix only (no 1D barcode): a scan of three
+    ' letters gives one document of the three pages.
+    <Fact>
+    Public Sub APatchCodeJobOfTwoDimensionalBarcodesOnlyKeepsEveryPage()
+        Dim saved As String = Nothing, pages As String = Nothing
+        Try
+            Run(Folder("letter", "letter", "letter"), "A4 patch 2D",
+                Sub(d)
+                    Setup(d)
+                    C(Of DevExpress.XtraEditors.CheckEdit)(d, "chkfilesep").Checked = True
+                    C(Of DevExpress.XtraEditors.RadioGroup)(d, "rdgFlSep").SelectedIndex = 2
+                    For Each r As DataRow In Fld(Of DataTable)(d, "dtBarcode").Select("BARNAME IN ('QR Code','Data Matrix')")
+                        r("BARBLN") = True
+                    Next
+                    Dim pop = C(Of DevExpress.XtraEditors.PopupContainerEdit)(d, "popBarcode")
+                    pop.ShowPopup()
+                    pop.ClosePopup()
+                    C(Of DevExpress.XtraEditors.SimpleButton)(d, "btnSave").PerformClick()
+                    saved = CStr(SqlServerFixture.Scalar("SELECT CAST(FILE_SEPTR AS VARCHAR(5)) + '|' + [OPTION] FROM SCAN_SETTING WHERE SCANSETTINGNAME='A4 patch 2D'"))
+                End Sub,
+                Sub(f) pages = PagesPerDocument(f))
+        Finally
+            Using cn As New Data.SqlClient.SqlConnection(SqlServerFixture.ConnectionString)
+                cn.Open()
+                SqlServerFixture.Exec(cn, "DELETE FROM SCAN_SETTING WHERE SCANSETTINGNAME LIKE 'A4 %'")
+            End Using
+        End Try
+        Assert.Equal("2|QR Code,Data Matrix<FALSE", saved)
+        Assert.Equal("3", pages)
+    End Sub
 End Class
