@@ -219,4 +219,40 @@ Public Class AdrBarcodeJobTests
         Assert.Equal("2|QR Code,Data Matrix<FALSE", saved)
         Assert.Equal("3", pages)
     End Sub
+
+    ' A job filed by the profile PF0001 that splits at Code 93 barcodes and fills the index from QR Code and Data
+    ' Matrix barcodes only (no 1D barcode): a scan of three letters gives one document of the three pages.
+    <Fact>
+    Public Sub ABarcodeJobFillingTheIndexFromTwoDimensionalBarcodesOnlyKeepsEveryPage()
+        Dim saved As String = Nothing, pages As String = Nothing
+        Using cn As New Data.SqlClient.SqlConnection(SqlServerFixture.ConnectionString)
+            cn.Open()
+            SqlServerFixture.Exec(cn, "INSERT INTO PROFILEPROPMAPPING (MAPID,PROFILEID,MAPPEDTO) VALUES (92,'PF0001','BASLOC')")
+        End Using
+        Try
+            Run(Folder("letter", "letter", "letter"), "A4 barcodes 2D",
+                Sub(d)
+                    Setup(d)
+                    C(Of DevExpress.XtraEditors.RadioGroup)(d, "rdgFilling").SelectedIndex = 1
+                    C(Of DevExpress.XtraEditors.LookUpEdit)(d, "lkpProfile").EditValue = "PF0001"
+                    C(Of DevExpress.XtraEditors.CheckEdit)(d, "chkAdvBarcd").Checked = True
+                    C(Of DevExpress.XtraEditors.CheckedComboBoxEdit)(d, "chkcmbBarcodes").SetEditValue("16,17")
+                    C(Of DevExpress.XtraEditors.LookUpEdit)(d, "lkpbarcodeSep").EditValue = "1"
+                    C(Of DevExpress.XtraEditors.LookUpEdit)(d, "lkpProfileBarcode").EditValue = "PF0001"
+                    C(Of DevExpress.XtraGrid.Views.Grid.GridView)(d, "gvbarcodemapping").SetRowCellValue(0, "BARVAL", "Barcode1")
+                    C(Of DevExpress.XtraEditors.SimpleButton)(d, "btnSave").PerformClick()
+                    saved = CStr(SqlServerFixture.Scalar("SELECT CAST(FILE_SEPTR AS VARCHAR(5)) + '|' + [OPTION] FROM SCAN_SETTING WHERE SCANSETTINGNAME='A4 barcodes 2D'"))
+                End Sub,
+                Sub(f) pages = PagesPerDocument(f))
+        Finally
+            Using cn As New Data.SqlClient.SqlConnection(SqlServerFixture.ConnectionString)
+                cn.Open()
+                SqlServerFixture.Exec(cn, "DELETE FROM SCAN_SETTING WHERE SCANSETTINGNAME LIKE 'A4 %'")
+                SqlServerFixture.Exec(cn, "DELETE FROM SCAN_BARCODEMAP")
+                SqlServerFixture.Exec(cn, "DELETE FROM PROFILEPROPMAPPING WHERE MAPID=92")
+            End Using
+        End Try
+        Assert.Equal("4|16384♠False♠False♠QR Code,Data Matrix", saved)
+        Assert.Equal("3", pages)
+    End Sub
 End Class
