@@ -274,8 +274,9 @@ Partial Public Class frmgdpict_scanner
                         Else
                             ' Without duplex a single blank page raises the flag at once. That
                             ' blank page then becomes the first page of the new document, unless
-                            ' blank pages are skipped further down.
-                            If oGdPictureImaging.IsBlank(m_imageid, dblBlnkPg) Then
+                            ' blank pages are skipped further down. A blank page while the document
+                            ' is still empty raises nothing.
+                            If iCount <> 0 AndAlso oGdPictureImaging.IsBlank(m_imageid, dblBlnkPg) Then
                                 blblukpg_bck_flgset = True
                             End If
                         End If
@@ -295,6 +296,7 @@ Partial Public Class frmgdpict_scanner
                                     strDocName = setFileName()
                                 End If
 
+                                iCount = 0
                                 iDocucnt += 1
                                 dr = dsscan.Tables("MASTER").NewRow()
                                 dr("DOCID") = iDocucnt
