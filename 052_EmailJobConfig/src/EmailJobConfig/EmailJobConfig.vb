@@ -306,6 +306,7 @@ Public Class EmailJobConfig
 
             'Update or add the record; the procedure returns the job's id (new on ADD)
             JobId = objDB.storeProcedureScalar("UPDATE_EMAILJOBTEMPLATECONFIG", sqlFields, sqlValues)
+            Return True
 
         Catch ex As Exception
             WriteLogServer(ex.ToString())
