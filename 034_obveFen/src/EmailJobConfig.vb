@@ -964,7 +964,7 @@ Public Class EmailJobConfig
             ParamDirectionArray.Add(1)
             ParamTypeArray.Add(SqlDbType.Int)
             ParamSizeArray.Add(4)
-            If String.IsNullOrEmpty(Monthday) Then
+            If Monthday = 0 Then
                 Monthday = -99
             End If
             ParamNameArray.Add("MONTHDAY")
@@ -1030,6 +1030,7 @@ Public Class EmailJobConfig
                 End If
                 objDB.storeProcedureDataTable("UPDATEATTACHMENTS", ParamNameArray1, ParamValueArray1, Nothing)
             Next
+            Return True
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
                 WriteLogError(ModMain.LogLocation.ClientLog, ex)
