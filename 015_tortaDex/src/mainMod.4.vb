@@ -914,7 +914,7 @@ Partial Module mainMod
                     ' into the outer handler. ICONID 74 is also the icon given to the Archive
                     ' cabinet below.
                     Dim FileStream As New System.IO.FileStream(Application.StartupPath & "\DefaultFiles\CABINETICON\Cabinet31_16.png", System.IO.FileMode.Open, System.IO.FileAccess.Read)
-                    Dim icondata() As Byte = New Byte(FileStream.Length) {}
+                    Dim icondata() As Byte = New Byte(FileStream.Length - 1) {}
                     FileStream.Position = 0
                     FileStream.Read(icondata, 0, CInt(FileStream.Length))
                     FileStream.Close()
