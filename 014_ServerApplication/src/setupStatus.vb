@@ -499,7 +499,7 @@ Public Class setupStatus
                 End If
             Catch ex As Exception
             End Try
-            If Not (srv.Databases(DBName) Is DBNull.Value) Then
+            If Not (srv.Databases(DBName) Is Nothing) Then
                 srv.KillAllProcesses(DBName)
             End If
         Catch ex As Exception
