@@ -555,6 +555,8 @@ Public Class setupStatus
             End If
         Catch ex As Exception
             WriteLogServer(ex.ToString)
+        Finally
+            conn.Dispose()
         End Try
 
     End Sub
