@@ -117,4 +117,23 @@ Public Class SetupTests
             End Using
         End Using
     End Sub
+
+    ' The sample documents' thumbnails are stored as whole PNG pictures: each ends with the PNG's closing IEND chunk.
+    <Fact>
+    Public Sub SampleDocumentThumbnailsAreStoredAsWholePngs()
+        Assert.Equal("lblSuccess", RunSetup("THUMBDB", "General"))
+        Dim iend As Byte() = {&H49, &H45, &H4E, &H44, &HAE, &H42, &H60, &H82}
+        Using c As New SqlConnection(SqlServerFixture.ConnectionString.Replace("Initial Catalog=DVSB", "Initial Catalog=THUMBDB"))
+            c.Open()
+            Using r As SqlDataReader = New SqlCommand("SELECT THUMBNAIL FROM CONTAINER WHERE THUMBNAIL IS NOT NULL", c).ExecuteReader()
+                Dim n As Integer = 0
+                While r.Read()
+                    Dim png As Byte() = CType(r(0), Byte())
+                    Assert.Equal(iend, png.Skip(png.Length - iend.Length).ToArray())
+                    n += 1
+                End While
+                Assert.NotEqual(0, n)
+            End Using
+        End Using
+    End Sub
 End Class
