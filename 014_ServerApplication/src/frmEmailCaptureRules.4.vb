@@ -265,8 +265,9 @@ Partial Public Class frmEmailCaptureRules
     End Sub
 
     Private Sub btnEmailPDF_ButtonClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles btnEmailPDF.ButtonClick
+        Dim fBrowsePath As OpenVault.frmOpenvault = Nothing
         Try
-            Dim fBrowsePath As New OpenVault.frmOpenvault(strUserId, "QSEARCH", "", False, "*.msg", "DV", False, OpenVault.frmOpenvault.OpenVaultCallFrom.fromOtherApps)
+            fBrowsePath = New OpenVault.frmOpenvault(strUserId, "QSEARCH", "", False, "*.msg", "DV", False, OpenVault.frmOpenvault.OpenVaultCallFrom.fromOtherApps)
             fBrowsePath.TopMost = True
 
             If fBrowsePath.ShowDialog() = Windows.Forms.DialogResult.OK Then
@@ -386,6 +387,10 @@ Partial Public Class frmEmailCaptureRules
             WriteLogServer(ex.ToString)
             If show_error Then
                 MsgBox(ex.ToString)
+            End If
+        Finally
+            If fBrowsePath IsNot Nothing Then
+                fBrowsePath.Dispose()
             End If
         End Try
     End Sub
