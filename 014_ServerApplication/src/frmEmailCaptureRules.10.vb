@@ -169,11 +169,11 @@ Partial Public Class frmEmailCaptureRules
 
                 ' emailFolderId is rebuilt as resolved IDs followed by the unresolved names, with
                 ' "♠" marking where the names begin. For example, "Root\A\New\Sub" with IDs
-                ' "11\22" gives "11\22♠\New\Sub". A fully resolved "Root\" with ID "11" gives
-                ' "11♠\".
+                ' "11\22" gives "11\22♠\New\Sub". Blank segments are skipped as in the loop above,
+                ' so a fully resolved "Root\" with ID "11" gives "11".
                 pathEmailSave = emailFolderName
                 Dim arrFolderID As String() = emailFolderId.Split("\").ToArray()
-                Dim arrFolderName As String() = btnEmailPDF.Text.Split("\").ToArray()
+                Dim arrFolderName As String() = btnEmailPDF.Text.Split("\").Where(Function(seg) Not String.IsNullOrWhiteSpace(seg)).ToArray()
                 Dim intFolderIdLength As Integer = arrFolderID.Count
                 For i As Integer = 0 To arrFolderName.Count - 1
                     If (i < intFolderIdLength) Then
