@@ -73,4 +73,42 @@ Public Class Issue136EmailCaptureTests
         Assert.Equal(40000, CInt(SqlServerFixture.Scalar("SELECT PORTNUMBER FROM EMAILCAPTURE WHERE CAPTURENAME=@p0", name)))
         f.Dispose()
     End Sub
+
+    ' A rule opened with Edit and its own name typed again with a trailing space goes on to the next step.
+    <Fact>
+    Public Sub ARuleKeepsItsOwnNameWithATrailingSpace()
+        Dim name As String = "e" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        If CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM FOLDERSTRUCTURE WHERE FOLDERNAME='Mail'")) = 0 Then SqlServerFixture.Scalar("INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME) VALUES ('FM00000136','Mail')")
+        Dim f As frmServer = Open("frmServer_trvLeft_Node35")
+        Dim page As Integer = -1
+        Using b As New Boxes(DialogResult.Yes)
+            b.On(Of frmEmailCaptureRules)(MailRule(Nothing))
+            b.On(Of frmEmailCapture)(Sub(d)
+                                         Boxes.Find(Of TextEdit)(d, "txtEmailName").Text = name
+                                         Boxes.Find(Of TextEdit)(d, "txtServer").Text = "127.0.0.1"
+                                         Boxes.Find(Of TextEdit)(d, "txtUserName").Text = "capture@example.org"
+                                         Boxes.Find(Of LookUpEdit)(d, "lkpMailServer").EditValue = 2
+                                         Dim folders As ComboBoxEdit = Boxes.Find(Of ComboBoxEdit)(d, "cmbFolder")
+                                         folders.Properties.Items.Add("INBOX")
+                                         folders.SelectedIndex = 0
+                                         Boxes.Find(Of SpinEdit)(d, "btnInterval").EditValue = 5
+                                         Boxes.Find(Of SimpleButton)(d, "btnNext1").Enabled = True
+                                         Click(d, "btnNext1")
+                                         Click(d, "btnAddNewRule")
+                                         b.On(Of frmEmailCaptureRules)(Sub(r)
+                                                                           Boxes.Find(Of TextEdit)(r, "txtRuleName").Text = "all mail "
+                                                                           Click(r, "btnNext2")
+                                                                           page = Boxes.Find(Of DevExpress.XtraTab.XtraTabControl)(r, "tcCaptureRules").SelectedTabPageIndex
+                                                                           r.Close()
+                                                                       End Sub)
+                                         View(d, "gdRulesList").FocusedRowHandle = 0
+                                         Click(d, "btnEditRule")
+                                         d.Close()
+                                     End Sub)
+            Click(f, "btnEmailSave")
+            Assert.Empty(b.Texts)
+        End Using
+        Assert.Equal(1, page)
+        f.Dispose()
+    End Sub
 End Class
