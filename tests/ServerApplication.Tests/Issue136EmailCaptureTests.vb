@@ -111,4 +111,24 @@ Public Class Issue136EmailCaptureTests
         Assert.Equal(1, page)
         f.Dispose()
     End Sub
+
+    ' A top folder typed as its bare name (the box adds the "\") is the folder itself: the rule stores its id, with
+    ' no folder left to create below it.
+    <Fact>
+    Public Sub AFolderTypedAsABareTopFolderNameIsStoredAsThatFolder()
+        Dim name As String = "e" & Guid.NewGuid.ToString("N").Substring(0, 8), folderId As String = "FB" & name.Substring(1, 8)
+        SqlServerFixture.Scalar("INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME) VALUES (@p0,@p1)", folderId, "Top" & name)
+        Dim f As frmServer = Open("frmServer_trvLeft_Node35")
+        Using b As New Boxes(DialogResult.Yes)
+            b.On(Of frmEmailCaptureRules)(MailRule("Top" & name))
+            b.On(Of frmEmailCapture)(Job(name, Nothing))
+            Click(f, "btnEmailSave")
+            Assert.Empty(b.Texts)
+        End Using
+        For Each col As String In {"EMAILBODYSAVELOCATION", "ATTACHMENTSAVELOCATION"}
+            Assert.Equal(folderId, SqlServerFixture.Scalar("SELECT " & col & " FROM EMAILCAPTUREFILLING WHERE RULEFILLINGID IN (SELECT RULEFILLINGID FROM EMAILCAPTURERULEFILLING " &
+                "WHERE EMAILCAPTUREID IN (SELECT EMAILCAPTUREID FROM EMAILCAPTURE WHERE CAPTURENAME=@p0))", name).ToString.Trim)
+        Next
+        f.Dispose()
+    End Sub
 End Class
