@@ -1722,7 +1722,8 @@ Public Class setupStatus
             End Try
             showPercentage = New DisplayPer(AddressOf changePercentage)
             Dim Length As Long = FileResp.ContentLength
-            Dim SaveFileStream As New System.IO.FileStream(whereToSave, System.IO.FileMode.Create)
+            Using FileResp
+            Using SaveFileStream As New System.IO.FileStream(whereToSave, System.IO.FileMode.Create)
             While True
                 Dim ReadBuffer(4095) As Byte
                 Dim Bytesize As Long = FileResp.GetResponseStream.Read(ReadBuffer, 0, 4096)
@@ -1735,8 +1736,8 @@ Public Class setupStatus
                 End If
                 SaveFileStream.Write(ReadBuffer, 0, Bytesize)
             End While
-            FileResp.GetResponseStream.Close()
-            SaveFileStream.Close()
+            End Using
+            End Using
             FileReq.Abort()
             FileReq = Nothing
             Return True
@@ -1906,7 +1907,8 @@ Public Class setupStatus
                 Return False
             End Try
             Dim Length As Long = FileResp.ContentLength
-            Dim SaveFileStream As New System.IO.FileStream(whereToSave, System.IO.FileMode.Create)
+            Using FileResp
+            Using SaveFileStream As New System.IO.FileStream(whereToSave, System.IO.FileMode.Create)
             While True
                 Dim ReadBuffer(4095) As Byte
                 Dim BytesSize As Integer = FileResp.GetResponseStream.Read(ReadBuffer, 0, 4096)
@@ -1916,8 +1918,8 @@ Public Class setupStatus
                 End If
                 SaveFileStream.Write(ReadBuffer, 0, BytesSize)
             End While
-            FileResp.GetResponseStream.Close()
-            SaveFileStream.Close()
+            End Using
+            End Using
 
             FileReq.Abort()
             FileReq = Nothing
