@@ -270,7 +270,8 @@ NEXT_LINE:
             End Try
 
             Dim total As Long = webresponse.ContentLength
-            Dim stream As New IO.FileStream(whereToSave, FileMode.Create)
+            Using webresponse
+            Using stream As New IO.FileStream(whereToSave, FileMode.Create)
 
             Do
                 Dim buff As Byte() = New Byte(4095) {}
@@ -284,8 +285,8 @@ NEXT_LINE:
                 End If
             Loop
 
-            webresponse.GetResponseStream.Close()
-            stream.Close()
+            End Using
+            End Using
 
             Application.DoEvents()
 
