@@ -869,7 +869,8 @@ Public Class frmUpdateStatus
             Dim FileSize As Long = response.ContentLength
             Dim FileByte As Long
             'Download in chunks
-            Dim fs As New System.IO.FileStream(whereToSave, IO.FileMode.Create)
+            Using response
+            Using fs As New System.IO.FileStream(whereToSave, IO.FileMode.Create)
 
             Do While True
                 ' Try to read the data
@@ -886,8 +887,8 @@ Public Class frmUpdateStatus
                 End If
             Loop
 
-            response.GetResponseStream.Close()
-            fs.Close()
+            End Using
+            End Using
             request.Abort() : request = Nothing
             Return True
         Catch ex As Exception
