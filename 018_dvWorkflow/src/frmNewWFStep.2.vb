@@ -133,6 +133,9 @@ Partial Public Class frmNewWFStep
             ' new step and for an edited step that has no auto-transition index yet.
             If OpMode = OpenMode.NewEntry Or (OpMode = OpenMode.EditEntry And objWFSteps.AUTOTRANSINDEXES = "") Then
                 cmbCondition.EditValue = 0
+            ElseIf dtCons.Select("ID = '" & CType(objWFSteps.AUTOTRANSINDEXCONDITION, Integer).ToString & "'").Length = 0 Then
+                ' A stored condition that this index's list does not offer starts at ID 0.
+                cmbCondition.EditValue = 0
             Else
                 ' A stored condition that cannot convert to Integer throws here. The catch then
                 ' logs it, and the display and value member setup below is skipped.
