@@ -743,6 +743,9 @@ Public Class frmNewWorkFlow
                             Exit For
                         End If
                     Next
+                    If WFTranFlag = False Then
+                        Exit For
+                    End If
                     ' Transitions removed from a step are kept in DELETEDSTEPTRANSITIONS and
                     ' deleted after that step's current transitions are saved.
                     For Each deletedTran As JalraVex.MelranexWorkflow.WFStepTransitions In wfstp.DELETEDSTEPTRANSITIONS
@@ -751,15 +754,20 @@ Public Class frmNewWorkFlow
                             Exit For
                         End If
                     Next
-                Next
-                ' Removed steps are deleted only after all remaining steps and their transitions
-                ' have been written.
-                For Each stp As JalraVex.MelranexWorkflow.WFSteps In objWorkflow.DeletedSteps
-                    WFStepsFlag = stp.SaveSteps(JalraVex.SaveMode.Delete, stp)
-                    If WFStepsFlag = False Then
+                    If WFTranFlag = False Then
                         Exit For
                     End If
                 Next
+                ' Removed steps are deleted only after all remaining steps and their transitions
+                ' have been written.
+                If WFStepsFlag = True Then
+                    For Each stp As JalraVex.MelranexWorkflow.WFSteps In objWorkflow.DeletedSteps
+                        WFStepsFlag = stp.SaveSteps(JalraVex.SaveMode.Delete, stp)
+                        If WFStepsFlag = False Then
+                            Exit For
+                        End If
+                    Next
+                End If
             End If
             ' The transaction commits only if the workflow, step and transition flags are all
             ' still True. Otherwise this method's transaction is rolled back.
