@@ -389,7 +389,7 @@ Public Class frmWFAuditLog
             ' to Nothing. The range runs from midnight of the from date to 23:59:59 of the to
             ' date, with dates written as MM/dd/yyyy.
             If ((dtpTrailFrom.EditValue = Nothing) Or (dtpTrailto.EditValue = Nothing)) = False Then
-                strDates = " AND (WFIM.INITIATEDATE BETWEEN '" + Format(dtpTrailFrom.DateTime, "MM/dd/yyyy") + "' AND '" + Format(dtpTrailto.DateTime, "MM/dd/yyyy ") + " 23:59:59')"
+                strDates = " AND (WFIM.INITIATEDATE BETWEEN '" + dtpTrailFrom.DateTime.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) + "' AND '" + dtpTrailto.DateTime.ToString("MM/dd/yyyy ", System.Globalization.CultureInfo.InvariantCulture) + " 23:59:59')"
             End If
 
             'Prepare Basic
