@@ -17,4 +17,24 @@ Partial Public Class WorkflowTests
             Assert.All(widths, Sub(w) Assert.True(w > 60, w.ToString))
         End Using
     End Sub
+
+    ' A step whose automatic transition tests a text index with "contains", switched to a date index: the date
+    ' conditions start at "=", not at a condition that list does not have.
+    <Fact>
+    Public Sub AStepSwitchedToADateIndexStartsAtTheFirstDateCondition()
+        SqlServerFixture.Scalar("DELETE FROM PROPERTIES WHERE PROPERTYID IN ('PP0961','PP0962'); INSERT INTO PROPERTIES (PROPERTYID,PROPERTYNAME,DATATYPE) VALUES ('PP0961','Customer','Text'),('PP0962','Due date','Date')")
+        Using New Boxes(DialogResult.OK)
+            Host()
+            Dim wf As Workflow = OneStep()
+            wf.Steps(0).ENABLEAUTOTRANSITION = True
+            wf.Steps(0).AUTOTRANSINDEXES = "PP0961"
+            wf.Steps(0).AUTOTRANSINDEXCONDITION = JalraVex.AutomaticTransitionCondition.Contains
+            Dim f As New frmNewWFStep(frmNewWFStep.OpenMode.EditEntry, wf.Steps(0), wf)
+            f.Show()
+            CType(Member(f, "lkpIndex"), DevExpress.XtraEditors.LookUpEdit).EditValue = "PP0962"
+            Dim condition As Object = CType(Member(f, "cmbCondition"), DevExpress.XtraEditors.LookUpEdit).EditValue
+            f.Dispose()
+            Assert.Equal(JalraVex.AutomaticTransitionCondition.EqualTo, CType(CInt(condition), JalraVex.AutomaticTransitionCondition))
+        End Using
+    End Sub
 End Class
