@@ -31,6 +31,30 @@ Public Class PurgeDesignerTests
         f.Dispose()
     End Sub
 
+    ' A server whose culture writes dates with dots: the day goes into the query and the question as 02/01/2026 all the same.
+    <Fact>
+    Public Sub FilesCreatedBeforeTheChosenDayArePurgedUnderAGermanCulture()
+        SqlServerFixture.Scalar("DELETE FROM CONTAINER WHERE FILEID IN ('FL00000963','FL00000964'); INSERT INTO CONTAINER (FILEID,FILENAME,FOLDERID,FILECREATEDDATE,DOCUMENTTYPE) VALUES ('FL00000963','old.pdf','FD00000961','2026-01-05','0'),('FL00000964','new.pdf','FD00000961','2026-03-05','0')")
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim f As frmServer = Open("frmServer_trvLeft_Node11")
+            Using b As New Boxes(DialogResult.Yes)
+                b.On(Of frmPurgeFiles)(Sub(d)
+                                           Boxes.Find(Of DateEdit)(d, "dtEditFile").DateTime = New Date(2026, 2, 1)
+                                           Click(d, "btnPurge")
+                                       End Sub)
+                Click(f, "btnFilePurge")
+                Assert.Equal({String.Format(Message("GN23"), "02/01/2026"), Message("PU4")}, b.Texts)
+            End Using
+            f.Dispose()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.Equal("new.pdf", CStr(SqlServerFixture.Scalar("SELECT FILENAME FROM CONTAINER WHERE FILEID IN ('FL00000963','FL00000964')")))
+        SqlServerFixture.Scalar("DELETE FROM CONTAINER WHERE FILEID='FL00000964'")
+    End Sub
+
     ' Shown without an owner, the designer still opens over the main window, not at the screen's top-left.
     <Fact>
     Public Sub WorkflowDesignerOpensOverTheMainWindow()
