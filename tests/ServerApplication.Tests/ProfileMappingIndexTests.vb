@@ -62,6 +62,20 @@ Public Class ProfileMappingIndexTests
         Next
     End Sub
 
+    ' A stored file name of the index PP10000, shown beside the index PP1000 listed first: its own name comes back.
+    <Fact>
+    Public Sub AFileNameOfAnIndexWhoseIdStartsWithAnotherIdShowsItsName()
+        Dim map As New DataTable
+        map.Columns.Add("MAPPEDTO")
+        map.Columns.Add("FORMAT")
+        map.Columns.Add("FORMATNAME")
+        map.Rows.Add("FLNAME", "PP10000-PP1000", "<<Size>>-<<Colour>>")
+        Using f As New frmPropFlnmMapping("PR0001", New ArrayList From {"PP1000♠Colour♠♠Text", "PP10000♠Size♠♠Text"}, map)
+            f.Show()
+            Assert.Equal("<<Size>>-<<Colour>>", Boxes.Find(Of MemoEdit)(f, "txtFileName").Text)
+        End Using
+    End Sub
+
     ' A stored value of a list index renamed in the dialog (Edit, the new text, Update, Yes) and the index saved.
     <Fact>
     Public Sub ARenamedListValueIsStoredOnce()
