@@ -414,6 +414,9 @@ namespace EvlaVia
                             // as "Client"; a segment like "x<<Client>>" is looked up as "xClient".
                             temp = variable.Replace(">>", "");
                             temp = temp.Replace("<<", "");
+                            // A date index picked with a part such as ": YYYY" is looked up by its name.
+                            foreach (var sfx in new[] { ": Date", ": DD", ": MMM", ": MM", ": YYYY" })
+                                if (temp.EndsWith(sfx)) { temp = temp.Substring(0, temp.Length - sfx.Length); break; }
                             if (temp != "")
                             {
                                 // Single quotes are doubled because the name is put inside a
