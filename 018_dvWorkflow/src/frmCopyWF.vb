@@ -42,17 +42,15 @@ Public Class frmCopyWF
 
             objDB.storeProcedureNonQuery("WF_CREATEWORKFLOWBYID", listValueName, listValue)
 
-            ' DialogResult becomes OK only after this method commits its own transaction; inside
-            ' an outer transaction the dialog stays open.
+            ' Inside an outer transaction the commit is left to its owner, but the result is still set.
             If blnDBTran And objDB.blnTran Then
                 objDB.CommitTran()
-
-                Me.DialogResult = System.Windows.Forms.DialogResult.OK
             End If
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
             listValueName = Nothing
             listValue = Nothing
         Catch ex As Exception
-            ' Errors are only logged; no message is shown and the dialog stays open.
+            ' Errors are logged and shown, and the dialog stays open.
             If mainmodule._controlUseAt = mainmodule.UseAt.Client Then
                 GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ElseIf mainmodule._controlUseAt = mainmodule.UseAt.Server Then
@@ -61,6 +59,7 @@ Public Class frmCopyWF
             If blnDBTran And objDB.blnTran Then
                 objDB.RollbackTran()
             End If
+            DevExpress.XtraEditors.XtraMessageBox.Show(Me, ex.Message, strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
