@@ -529,7 +529,7 @@ Public Class EmailJobConfig
     End Function
     Public Function setEmailSchedule(ByVal taskname As String, ByVal mode As Boolean) As Integer Implements IEmailJobConfig.setEmailSchedule
         Try
-            Dim ts As New TaskService()
+            Using ts As New TaskService()
             ' Any task already registered under this name is deleted first, so only the trigger
             ' built below is active after registration.
             If ts.GetTask("Melranex Email Job - " & taskname) IsNot Nothing Then
@@ -604,9 +604,10 @@ Public Class EmailJobConfig
             ' id as its only argument. The path is wrapped in quotes so that a folder name
             ' containing spaces still runs.
             td.Actions.Add(New ExecAction("""" & System.Windows.Forms.Application.StartupPath() & "\dvAutoEml.exe""", Me.JobId.ToString(), Nothing))
-            ts.RootFolder.RegisterTaskDefinition("Melranex Email Job - " & taskname, td, TaskCreation.CreateOrUpdate, Nothing, Nothing, TaskLogonType.InteractiveToken)
+            ts.RootFolder.RegisterTaskDefinition("Melranex Email Job - " & taskname, td, TaskCreation.CreateOrUpdate, "SYSTEM", Nothing, TaskLogonType.ServiceAccount)
             ' -1 means the task was registered; the catch block returns 0.
             Return -1
+            End Using
         Catch ex As Exception
             ' On failure with mode False, the job is switched off in EMAILJOBCONFIGURATION, so the
             ' stored job is not left enabled without a scheduled task. In either mode the error is
