@@ -575,8 +575,8 @@ namespace EvlaVia
                                     else if (Convert.ToInt16(spnfixed_digits.Value) > 1)
                                     {
                                         // This builds a regex-like mask. For 5 digits and 2
-                                        // decimals the result is "([0-9]{5}\.)[0-9]{2} ", with a
-                                        // trailing space. With 0 decimals the group is just
+                                        // decimals the result is "([0-9]{5}\.)[0-9]{2}". With 0
+                                        // decimals the group is just
                                         // closed: "([0-9]{5})". When digits is 0 nothing opens the
                                         // group. In that case only the decimals part (if any) is
                                         // appended, and with no decimals the mask stays empty.
@@ -584,7 +584,7 @@ namespace EvlaVia
                                     }
                                     if (Convert.ToInt16(spndecimals.Value) > 0)
                                     {
-                                        maskstring = maskstring + @"\.)[0-9]{" + spndecimals.Value + "} ";
+                                        maskstring = maskstring + @"\.)[0-9]{" + spndecimals.Value + "}";
                                     }
                                     else
                                     {
@@ -811,7 +811,7 @@ namespace EvlaVia
                                     }
                                     if (Convert.ToInt16(spndecimals.Value) > 0)
                                     {
-                                        maskstring = maskstring + @"\.)[0-9]{" + spndecimals.Value + "} ";
+                                        maskstring = maskstring + @"\.)[0-9]{" + spndecimals.Value + "}";
                                     }
                                     else
                                     {
