@@ -91,6 +91,40 @@ Public Class EditorsJobsExportTests
         f.Dispose()
     End Sub
 
+    ' An e-mail job's task runs as the system account, so it also runs while no user is logged on.
+    <Fact>
+    Public Sub EmailJobTaskRunsAsTheSystemAccount()
+        Dim f As frmServer = Open("frmServer_trvLeft_Node38")
+        Using b As New Boxes
+            b.On(Of OpenVault.frmOpenvault)(Sub(v)
+                                                v.arrIDPath.Add("FD00000901")
+                                                v.arrNamePath.Add("DV\Legal")
+                                                v.DialogResult = DialogResult.OK
+                                            End Sub)
+            b.On(Of frmAutoEmail)(Sub(d)
+                                      Boxes.Find(Of TextEdit)(d, "txtJobName").Text = "Renewal notice"
+                                      Click(d, "btnAddFolder")
+                                      Boxes.Find(Of ComboBoxEdit)(d, "cmbApplyToFolder").SelectedIndex = 0
+                                      Boxes.Find(Of LookUpEdit)(d, "cmbRuleProfile").EditValue = "PR0901"
+                                      Click(d, "btnNext")
+                                      Boxes.Find(Of TextEdit)(d, "txtTo").Text = "legal@corp.example"
+                                      Click(d, "btnSave")
+                                  End Sub)
+            Click(f, "btnNewRule")
+        End Using
+        Using ts As New TaskService
+            Dim p As TaskPrincipal = ts.GetTask("Melranex Email Job - Renewal notice").Definition.Principal
+            Assert.Equal("SYSTEM", p.UserId)
+            Assert.Equal(TaskLogonType.ServiceAccount, p.LogonType)
+        End Using
+        Dim gv As GridView = Grid(f, "gdEmailSetupConfig")
+        Focus(gv, "JOBNAME", "Renewal notice")
+        Using b As New Boxes(DialogResult.Yes)
+            Click(f, "btnDeleteRule")
+        End Using
+        f.Dispose()
+    End Sub
+
     <Fact>
     Public Sub EmailJobIsAddedEditedAndDeletedWithItsTask()
         Dim f As frmServer = Open("frmServer_trvLeft_Node38")
