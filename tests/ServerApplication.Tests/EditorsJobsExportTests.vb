@@ -280,6 +280,43 @@ Public Class EditorsJobsExportTests
         f.Dispose()
     End Sub
 
+    ' A data export job renamed in letter case only keeps its scheduled task (task names ignore case).
+    <Fact>
+    Public Sub DataExportJobRenamedInCaseKeepsItsTask()
+        Dim target As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "dvsb-export-" & Guid.NewGuid.ToString("N"))).FullName
+        Dim f As frmServer = Open("frmServer_trvLeft_Node32")
+        Using b As New Boxes
+            b.On(Of OpenVault.frmOpenvault)(Sub(v)
+                                                v.arrIDPath.Add("DV")
+                                                v.arrNamePath.Add("DV")
+                                                v.DialogResult = DialogResult.OK
+                                            End Sub)
+            b.On(Of frmDataExportEntry)(Sub(d)
+                                            FillExport(d, "Monthly copy", target)
+                                            Click(d, "btnSave")
+                                        End Sub)
+            Click(f, "btnNewDataExport")
+        End Using
+        Dim gv As GridView = Grid(f, "gdDataExport")
+        Focus(gv, "JOBNAME", "Monthly copy")
+        Using b As New Boxes
+            b.On(Of frmDataExportEntry)(Sub(d)
+                                            Boxes.Find(Of TextEdit)(d, "txtJobName").Text = "MONTHLY copy"
+                                            Click(d, "btnSave")
+                                            If d.Visible Then d.Close()
+                                        End Sub)
+            Click(f, "btnEditDataExport")
+        End Using
+        Assert.Contains("MONTHLY copy", Column(gv, "JOBNAME"))
+        Assert.True(TaskExists("MelranexDataExport_MONTHLY copy"))
+        Focus(gv, "JOBNAME", "MONTHLY copy")
+        Using b As New Boxes(DialogResult.Yes)
+            b.On(Of frmDataExportEntry)(Sub(d) Click(d, "btnDeleteDataExport"))
+            Click(f, "btnEditDataExport")
+        End Using
+        f.Dispose()
+    End Sub
+
     <Fact>
     Public Sub DataExportDialogRefusesAnEmptyOrTakenNameAndAnEmptySource()
         SqlServerFixture.Scalar("DELETE FROM EXP_DATAEXPORTJOBS WHERE JOBID=901; INSERT INTO EXP_DATAEXPORTJOBS (JOBID,JOBNAME,SOURCE,EXPORTTO,VERSIONING) VALUES (901,'Taken','DV','/tmp',0)")
