@@ -120,6 +120,30 @@ Public Class RestoreExportIndexTests
         f.Dispose()
     End Sub
 
+    ' A typed Text index whose new data type is refused at the question keeps its values when saved.
+    <Fact>
+    Public Sub ARefusedTypeChangeKeepsTheValues()
+        Dim index As String = "i" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        SqlServerFixture.Scalar("DELETE FROM PROPERTYVALUE WHERE PROPERTYID='PP0977'; DELETE FROM PROPERTIES WHERE PROPERTYID='PP0977'")
+        SqlServerFixture.Scalar("INSERT INTO PROPERTIES (PROPERTYID,PROPERTYNAME,DATATYPE,PROPERTYFLAG) VALUES ('PP0977',@p0,'Text','1'); INSERT INTO PROPERTYVALUE (PID,PROPERTYID,PROPERTYVALUE) VALUES (1,'PP0977','North'),(2,'PP0977','South')", index)
+        Dim f As frmServer = Open("frmServer_trvLeft_Node7")
+        Boxes.Find(Of DevExpress.XtraTab.XtraTabControl)(f, "tcProfileProperty").SelectedTabPage = Boxes.Find(Of DevExpress.XtraTab.XtraTabPage)(f, "XtraTabPage3")
+        Using b As New Boxes(DialogResult.No)
+            b.On(Of frmAddProperties)(Sub(d)
+                                          Boxes.Find(Of ComboBoxEdit)(d, "cmbData").SelectedItem = "Numeric"
+                                          Press(d, "cmdSave")
+                                          If d.Visible Then d.Close()
+                                      End Sub)
+            Dim gv As GridView = View(f, "gdProperty")
+            gv.FocusedRowHandle = Rows(gv, "PROPERTYNAME").IndexOf(index)
+            Click(f, "cmdEditProp")
+            Assert.Contains(CStr(MainModule.GetMethod("Message").Invoke(Nothing, {"PP8"})), b.Texts)
+        End Using
+        Assert.Equal("Text", SqlServerFixture.Scalar("SELECT DATATYPE FROM PROPERTIES WHERE PROPERTYID='PP0977'"))
+        Assert.Equal({"North", "South"}, CType(M("objDB"), DBOperation.clsSQLDBOperation).cmdDataTable("SELECT PROPERTYVALUE FROM PROPERTYVALUE WHERE PROPERTYID='PP0977' ORDER BY PROPERTYVALUE").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
+        f.Dispose()
+    End Sub
+
     ' 8. File name mapping: the arrow of "Insert field" opens its menu, whose item goes into the file name.
     <Fact>
     Public Sub InsertFieldsArrowPutsAFieldIntoTheFileName()
