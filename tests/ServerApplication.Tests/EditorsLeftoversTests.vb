@@ -226,4 +226,22 @@ Public Class EditorsLeftoversTests
         End Using
         f.Dispose()
     End Sub
+
+    ' A DSN chosen in the connection dialog fills in its server and user; Save, stopped for the missing password,
+    ' leaves the main window's own connection open.
+    <Fact>
+    Public Sub SavingADsnLeavesTheMainConnectionOpen()
+        fx.SetRegistry(Microsoft.Win32.Registry.LocalMachine, "SOFTWARE\ODBC\ODBC.INI\ODBC Data Sources", "Sales977", "SQL Server")
+        fx.SetRegistry(Microsoft.Win32.Registry.LocalMachine, "SOFTWARE\ODBC\ODBC.INI\Sales977", "Server", "srv01")
+        fx.SetRegistry(Microsoft.Win32.Registry.LocalMachine, "SOFTWARE\ODBC\ODBC.INI\Sales977", "LastUser", "sa")
+        SqlServerFixture.Scalar("DELETE FROM DSNCONNECTIONDATA WHERE DSNNAME='Sales977'")
+        Using b As New Boxes, d As New frmDSNConnection
+            d.Show()
+            Boxes.Find(Of ComboBoxEdit)(d, "cmbDsnList").SelectedItem = "Sales977"
+            Assert.Equal("srv01|sa", Boxes.Find(Of TextEdit)(d, "txtSqlServerName").Text & "|" & Boxes.Find(Of TextEdit)(d, "txtUserName").Text)
+            Click(d, "btnSave")
+            Assert.Equal({CStr(MainModule.GetMethod("Message").Invoke(Nothing, {"EXT5"}))}, b.Texts)
+        End Using
+        Assert.True(CType(M("objDB"), DBOperation.clsSQLDBOperation).blnConOpen)
+    End Sub
 End Class
