@@ -98,21 +98,23 @@ namespace EvlaVia
                         DataSet dsAsgnInd = objDB.cmdDataset("SELECT PROFILE.PROFILEID,PROFILE.PROFILENAME,PROFILE.ISLIVE,PROFILE.PROFILEDESC,PROFILEPROPERTIES.PROFILEID,PROFILEPROPERTIES.PROPERTYID,PROFILEPROPERTIES.REQUIREDFIELD,PROFILEPROPERTIES.DEFAULTVALUE,"
                             + "PROPERTIES.PROPERTYID,PROPERTIES.PROPERTYNAME,PROPERTIES.PROPERTYDESC,PROPERTIES.DATATYPE, PROPERTIES.INHERITED, PROPERTIES.PROPERTYFLAG "
                             + "FROM PROFILE,PROPERTIES,PROFILEPROPERTIES WHERE (PROFILE.PROFILEID='" + Profileid.Replace("'", "''") + "') AND (PROFILEPROPERTIES.PROFILEID='" + Profileid.Replace("'", "''") + "') AND (PROFILEPROPERTIES.PROPERTYID=PROPERTIES.PROPERTYID)ORDER BY PROFILEPROPERTIES.SEQUENCE");
+                        // A profile with no indexes has no joined rows; its own row is then read from PROFILE.
+                        DataTable dtHdr = dsAsgnInd.Tables[0].Rows.Count > 0 ? dsAsgnInd.Tables[0] : Common.Query("SELECT PROFILEID,PROFILENAME,ISLIVE,PROFILEDESC FROM PROFILE WHERE PROFILEID=@p0", Profileid);
 
 
                         PropertyTable();
 
-                        txtprofname.Text = dsAsgnInd.Tables[0].Rows[0]["PROFILENAME"].ToString();
-                        txtDesc.Text = dsAsgnInd.Tables[0].Rows[0]["PROFILEDESC"].ToString();
+                        txtprofname.Text = dtHdr.Rows[0]["PROFILENAME"].ToString();
+                        txtDesc.Text = dtHdr.Rows[0]["PROFILEDESC"].ToString();
 
 
 
-                        hfProfileID.Set("PROFILEID", dsAsgnInd.Tables[0].Rows[0]["PROFILEID"].ToString());
-                        hfProfileID.Set("PROFILENAME", dsAsgnInd.Tables[0].Rows[0]["PROFILENAME"].ToString());
+                        hfProfileID.Set("PROFILEID", dtHdr.Rows[0]["PROFILEID"].ToString());
+                        hfProfileID.Set("PROFILENAME", dtHdr.Rows[0]["PROFILENAME"].ToString());
                         hfProfileID.Set("PROFADDED", "");
                         hfProfileID.Set("PROFRMVD", "");
                         hfProfileID.Set("DEFADDED", "");
-                        hfProfileID.Set("ISLIVE", "FALSE");
+                        hfProfileID.Set("ISLIVE", dtHdr.Rows[0]["ISLIVE"].ToString().ToUpperInvariant());
 
                         foreach (DataRow dren in dsAsgnInd.Tables[0].Rows)
                         {
@@ -170,7 +172,7 @@ namespace EvlaVia
 
                         dtprofMap = new DataTable();
                         Create_table_profilepropmap();
-                        dtprofMap = objDB.cmdDataTable("SELECT MAPID, PROFILEID, MAPPEDTO, FORMAT, LOCKED, FORMATNAME FROM PROFILEPROPMAPPING WHERE PROFILEID='" + dsAsgnInd.Tables[0].Rows[0]["PROFILEID"].ToString().Replace("'", "''") + "'");
+                        dtprofMap = objDB.cmdDataTable("SELECT MAPID, PROFILEID, MAPPEDTO, FORMAT, LOCKED, FORMATNAME FROM PROFILEPROPMAPPING WHERE PROFILEID='" + dtHdr.Rows[0]["PROFILEID"].ToString().Replace("'", "''") + "'");
 
 
                         // INDEXTYPE=1 is a constant column in this query, and only rows with
