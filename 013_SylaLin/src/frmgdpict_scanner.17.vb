@@ -292,6 +292,7 @@ Partial Public Class frmgdpict_scanner
                             Else
                                 ioption = 3
                             End If
+                            scan_Resolution.Dispose()
 
 
                             If ioption <> 3 Then
@@ -547,6 +548,7 @@ Partial Public Class frmgdpict_scanner
                             Else
                                 ioption = 3
                             End If
+                            scan_Resolution.Dispose()
 
 
                             If ioption <> 3 Then
