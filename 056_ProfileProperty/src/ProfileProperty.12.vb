@@ -554,7 +554,7 @@ Partial Class ProfileProperty
                 If dr("BLNDYNPATH") = True Then
                     Dim rows1 = dtProfPropMap.Select("MAPPEDTO='BASLOC'")
                     If rows1.Count > 0 Then
-                        If Not (dr("DYNPATH") Is DBNull.Value) And dr("DYNPATH") <> "" Then
+                        If Not (dr("DYNPATH") Is DBNull.Value) AndAlso dr("DYNPATH") <> "" Then
 
                             ' The target is FORMATNAME alone, or FORMATNAME plus "\" plus DYNPATH
                             ' when DYNPATH has text.
