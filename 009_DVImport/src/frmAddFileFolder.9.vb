@@ -41,7 +41,7 @@ Partial Public Class frmAddFileFolder
                             Dim objfrmDownloadOCR As New frmDownloadOCR("ARABIC")
                             ' Only an OK result counts as a finished download. The file is not
                             ' checked again before the choice is saved.
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 ' The setting stores the Tesseract_Dict value for the label, not
                                 ' the label itself. It is written before the other toggles are
                                 ' cleared. If the clearing throws, the Catch returns False, but
@@ -76,7 +76,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\bul.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("BULGARIAN")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("BULGARIAN"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -95,7 +95,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\cat.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("CATALAN")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("CATALAN"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -116,7 +116,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\ces.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("CZECH")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("CZECH"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -139,7 +139,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\chi_sim.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("CHINESE-SIMPLIFIED")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("CHINESE-SIMPLIFIED"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -160,7 +160,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\chi_tra.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("CHINESE-TRADITIONAL")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("CHINESE-TRADITIONAL"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -181,7 +181,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\hrv.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("CROATIAN")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("CROATIAN"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -200,7 +200,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\dan.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("DANISH")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("DANISH"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -223,7 +223,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\dan-frak.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("DANISH-FRAKTUR")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("DANISH-FRAKTUR"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -244,7 +244,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\nld.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("DUTCH")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("DUTCH"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -265,7 +265,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\eng.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("ENGLISH")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("ENGLISH"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -286,7 +286,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\deu-frak.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("FRAKTUR")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("FRAKTUR"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -305,7 +305,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\fra.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("FRENCH")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("FRENCH"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -325,7 +325,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\deu.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("GERMAN")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("GERMAN"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -346,7 +346,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\ell.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("GREEK")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("GREEK"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -365,7 +365,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\fin.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("FINNISH")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("FINNISH"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -384,7 +384,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\heb.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("HEBREW")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("HEBREW"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -403,7 +403,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\hin.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("HINDI")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("HINDI"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -422,7 +422,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\hun.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("HUNGARIAN")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("HUNGARIAN"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -441,7 +441,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\ind.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("INDONESIAN")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("INDONESIAN"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -460,7 +460,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\ita.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("ITALIAN")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("ITALIAN"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -479,7 +479,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\jpn.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("JAPANESE")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("JAPANESE"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -498,7 +498,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\kor.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("KOREAN")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("KOREAN"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -517,7 +517,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\lav.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("LATVIAN")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("LATVIAN"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -536,7 +536,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\lit.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("LITHUANIAN")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("LITHUANIAN"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -555,7 +555,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\nor.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("NORWEGIAN")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("NORWEGIAN"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -574,7 +574,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\pol.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("POLISH")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("POLISH"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -593,7 +593,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\por.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("PORTUGUESE")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("PORTUGUESE"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -612,7 +612,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\ron.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("ROMANIAN")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("ROMANIAN"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -631,7 +631,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\rus.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("RUSSIAN")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("RUSSIAN"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -650,7 +650,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\slk.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("SLOVAK")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("SLOVAK"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -672,7 +672,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\slk-frak.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("SLOVAK-FRAKTUR")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("SLOVAK-FRAKTUR"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -691,7 +691,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\slv.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("SLOVENIAN")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("SLOVENIAN"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -710,7 +710,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\spa.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("SPANISH")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("SPANISH"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -729,7 +729,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\srp.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("SERBIAN")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("SERBIAN"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -748,7 +748,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\swe.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("SWEDISH")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("SWEDISH"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -767,7 +767,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\tgl.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("TAGALOG")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("TAGALOG"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -786,7 +786,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\tha.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("THAI")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("THAI"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -805,7 +805,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\tur.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("TURKISH")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("TURKISH"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -827,7 +827,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\ukr.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("UKRANIAN")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("UKRANIAN"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -846,7 +846,7 @@ Partial Public Class frmAddFileFolder
                     If Not System.IO.File.Exists(Application.StartupPath & "\OCR\vie.traineddata") Then
                         If XtraMessageBox.Show(MainModule.Message("A338"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             Dim objfrmDownloadOCR As New frmDownloadOCR("VIETNAMESE")
-                            If objfrmDownloadOCR.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                            If ShowDownloadDialog(objfrmDownloadOCR) = System.Windows.Forms.DialogResult.OK Then
                                 objUserDefaults.SetTagCodeValue(MelranexUserSettings.UserSettings.UserProperty.Tag_Code, Tesseract_Dict.Item("VIETNAMESE"))
                                 removeChk_otherbtns_ocr(Language)
                                 Return True
@@ -873,6 +873,14 @@ Partial Public Class frmAddFileFolder
             If show_error Then Windows.Forms.MessageBox.Show(ex.ToString)
         End Try
 
+    End Function
+
+    Private Function ShowDownloadDialog(ByVal objfrmDownloadOCR As frmDownloadOCR) As System.Windows.Forms.DialogResult
+        Try
+            Return objfrmDownloadOCR.ShowDialog()
+        Finally
+            objfrmDownloadOCR.Dispose()
+        End Try
     End Function
 
 End Class
