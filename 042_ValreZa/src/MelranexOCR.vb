@@ -1156,7 +1156,7 @@ Protected Overrides Sub OnStart(ByVal args() As String)
         End Try
     End Function
     ''' <summary>
-    ''' Returns the highest resolution among the embedded images, taking the larger of each image's
+    ''' Returns the highest resolution among the page's embedded images, taking the larger of each image's
     ''' horizontal and vertical value. For example, images at 300x300 and 200x400 give 400. Returns
     ''' 0 when there are no images or after an exception. A separate GdPicturePDF is used, so the
     ''' document open in gdPicPdf and its selected page stay as they are.
@@ -1169,6 +1169,7 @@ Protected Overrides Sub OnStart(ByVal args() As String)
 
         Try
             hPDF1.LoadFromFile(path, False)
+            hPDF1.SelectPage(page)
 
             For nodePos As Integer = 1 To hPDF1.GetPageImageCount()
 
