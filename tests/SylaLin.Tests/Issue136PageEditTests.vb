@@ -76,4 +76,31 @@ Public Class Issue136PageEditTests
         Assert.Equal(3, pages)
         Assert.Equal(pageFile, shownFile)
     End Sub
+    ' Four pages scanned, the first ticked, then Insert rescan with two more sheets in the feeder: both come right after
+    ' the first page, in the order scanned.
+    <Fact>
+    Public Sub InsertRescanPutsTheNewPagesRightAfterTheTickedPageInScanOrder()
+        Dim dir As String = ScannerFolder(4)
+        Dim before As String = Nothing, after As String = Nothing, added As New List(Of String)
+        Using b As New Boxes
+            b.On(Of frmdialogscan)(Sub(d) C(Of DevExpress.XtraEditors.SimpleButton)(d, "btnDoneScan").PerformClick())
+            b.On(Of frmgdpict_scanner)(Sub(f)
+                                           Scan(f)
+                                           before = PageOrder(f)
+                                           Thumbs(f)(0).Checked = True
+                                           AddSheet(dir, 5)
+                                           AddSheet(dir, 6)
+                                           C(Of DevExpress.XtraBars.BarItem)(f, "tbtnInsertRescan").PerformClick()
+                                           after = PageOrder(f)
+                                           f.Close()
+                                       End Sub)
+            MainModule.Main()
+        End Using
+        Environment.SetEnvironmentVariable("DVSB_SCANNER_DIR", Nothing)
+        Dim old() As String = before.Split(","c)
+        Assert.Equal(4, old.Length)
+        added.AddRange(after.Split(","c).Except(old).OrderBy(Function(id) CInt(id)))
+        Assert.Equal(2, added.Count)
+        Assert.Equal(String.Join(",", {old(0)}.Concat(added).Concat(old.Skip(1))), after)
+    End Sub
 End Class
