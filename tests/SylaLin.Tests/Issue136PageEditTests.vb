@@ -103,4 +103,31 @@ Public Class Issue136PageEditTests
         Assert.Equal(2, added.Count)
         Assert.Equal(String.Join(",", {old(0)}.Concat(added).Concat(old.Skip(1))), after)
     End Sub
+
+    ' Four pages scanned, the last ticked, then Rescan selected with two sheets: the first takes the ticked page's
+    ' place, the second comes after it, at the end of the document.
+    <Fact>
+    Public Sub RescanOfTheLastPageAddsTheExtraSheetAfterIt()
+        Dim dir As String = ScannerFolder(4)
+        Dim before As String = Nothing, after As String = Nothing
+        Using b As New Boxes
+            b.On(Of frmdialogscan)(Sub(d) C(Of DevExpress.XtraEditors.SimpleButton)(d, "btnDoneScan").PerformClick())
+            b.On(Of frmgdpict_scanner)(Sub(f)
+                                           Scan(f)
+                                           before = PageOrder(f)
+                                           Thumbs(f)(3).Checked = True
+                                           AddSheet(dir, 5)
+                                           AddSheet(dir, 6)
+                                           C(Of DevExpress.XtraBars.BarItem)(f, "tbtnReplaceSelRescan").PerformClick()
+                                           after = PageOrder(f)
+                                           f.Close()
+                                       End Sub)
+            MainModule.Main()
+        End Using
+        Environment.SetEnvironmentVariable("DVSB_SCANNER_DIR", Nothing)
+        Dim old() As String = before.Split(","c)
+        Assert.Equal(4, old.Length)
+        Dim added As String = after.Split(","c).Except(old).Single()
+        Assert.Equal(before & "," & added, after)
+    End Sub
 End Class
