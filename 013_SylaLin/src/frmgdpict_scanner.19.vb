@@ -1182,9 +1182,8 @@ Partial Public Class frmgdpict_scanner
                                         End If
                                         Dim rwprnt As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt.ToString & "'")
                                         Dim rwprntObj As DataRow() = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt.ToString & "'")
-                                        ' This is a single-line If, so it covers only the
-                                        ' extension removal. The line below strips "♠" either way.
                                         If rwprnt(0)("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) Then rwprnt(0)("NAME") = rwprnt(0)("NAME").ToString.Remove(rwprnt(0)("NAME").ToString.Length - getExtension().Length).Replace("♠", "")
+                                        rwprnt(0)("NAME") = rwprnt(0)("NAME").ToString.Replace("♠", "")
                                         rwprntObj(0)("DOCNAME") = rwprnt(0)("NAME").ToString.Replace("♠", "")
 
                                         sylaLin.UpdateDocumentName(rwprntObj(0)("DOCID"), rwprntObj(0)("DOCNAME"))
