@@ -412,7 +412,7 @@ Partial Public Class frmServer
                 Series2.Label.PointOptions.PointView = PointView.Values
                 ChartTitle2.Text = My.Resources.Resources.TotalFilesbyProfile
                 Chart.Titles.Add(ChartTitle2)
-                Series2.Label.PointOptions.ValueNumericOptions.Format = NumericFormat.Percent
+                Series2.Label.PointOptions.ValueNumericOptions.Format = NumericFormat.General
                 ' The cast to XYDiagram relies on the bar series having already been added to
                 ' Chart earlier in this method. Rotated turns the bars horizontal so long argument
                 ' names read along the axis.
@@ -500,7 +500,7 @@ Partial Public Class frmServer
                 Series2.Label.PointOptions.PointView = PointView.Values
                 ChartTitle2.Text = My.Resources.messages.EXTCHARTTITLE
                 Chart.Titles.Add(ChartTitle2)
-                Series2.Label.PointOptions.ValueNumericOptions.Format = NumericFormat.Percent
+                Series2.Label.PointOptions.ValueNumericOptions.Format = NumericFormat.General
                 CType(Chart.Diagram, DevExpress.XtraCharts.XYDiagram).Rotated = True
                 Chart.Legend.Visible = False
                 Chart.Dock = DockStyle.Fill
@@ -577,7 +577,7 @@ Partial Public Class frmServer
                 Series2.ValueScaleType = ScaleType.Numerical
                 Series2.ValueDataMembers.AddRange(New String() {"Column2"})
                 Series2.Label.PointOptions.PointView = PointView.Values
-                Series2.Label.PointOptions.ValueNumericOptions.Format = NumericFormat.Percent
+                Series2.Label.PointOptions.ValueNumericOptions.Format = NumericFormat.General
                 ChartTitle2.Text = My.Resources.messages.CABCHARTTITLE
                 Chart.Titles.Add(ChartTitle2)
                 CType(Chart.Diagram, DevExpress.XtraCharts.XYDiagram).Rotated = True
@@ -656,7 +656,7 @@ Partial Public Class frmServer
                 Series2.ValueScaleType = ScaleType.Numerical
                 Series2.ValueDataMembers.AddRange(New String() {"Column3"})
                 Series2.Label.PointOptions.PointView = PointView.Values
-                Series2.Label.PointOptions.ValueNumericOptions.Format = NumericFormat.Percent
+                Series2.Label.PointOptions.ValueNumericOptions.Format = NumericFormat.General
                 CType(Chart.Diagram, DevExpress.XtraCharts.XYDiagram).Rotated = True
                 ChartTitle2.Text = My.Resources.messages.OCRCHARTTITLE
                 Chart.Titles.Add(ChartTitle2)
@@ -734,7 +734,7 @@ Partial Public Class frmServer
                 Series2.ValueScaleType = ScaleType.Numerical
                 Series2.ValueDataMembers.AddRange(New String() {"Column2"})
                 Series2.Label.PointOptions.PointView = PointView.Values
-                Series2.Label.PointOptions.ValueNumericOptions.Format = NumericFormat.Percent
+                Series2.Label.PointOptions.ValueNumericOptions.Format = NumericFormat.General
                 CType(Chart.Diagram, DevExpress.XtraCharts.XYDiagram).Rotated = True
                 Chart.Legend.Visible = False
                 ChartTitle2.Text = My.Resources.messages.OWNCHARTTITLE
@@ -811,7 +811,7 @@ Partial Public Class frmServer
                 Series2.ValueScaleType = ScaleType.Numerical
                 Series2.ValueDataMembers.AddRange(New String() {"Column2"})
                 Series2.Label.PointOptions.PointView = PointView.Values
-                Series2.Label.PointOptions.ValueNumericOptions.Format = NumericFormat.Percent
+                Series2.Label.PointOptions.ValueNumericOptions.Format = NumericFormat.General
                 Chart.Legend.Visible = False
                 ChartTitle2.Text = My.Resources.messages.COUTCHARTTITLE
                 Chart.Titles.Add(ChartTitle2)
