@@ -15,6 +15,7 @@ Partial Public Class frmSetup
                 ' here.
                 notify.Dispose()
                 Me.Close()
+                Exit Sub
             End If
             wpdatabase.Text = My.Resources.frmSetup_wpdatabase_Text
             wpdatabase.DescriptionText = My.Resources.frmSetup_wpdatabase_DescriptionText
