@@ -106,7 +106,10 @@ Partial Public Class frmSetup
                         lblDocsLoc_summary.Text = IIf(txtDocsLoc.Text.Trim().ToString().EndsWith("\"), txtDocsLoc.Text.Trim() + "DVSB Data", txtDocsLoc.Text.Trim() + "\DVSB Data")
                         lblDocsLoc_summary.Text = "<b>" & lblDocsLoc_summary.Text & "</b>"
                     Else
-                        lblDocsLoc_summary.Text = getDBPath(txtInstanceName.Text.Trim(), txtpwd.Text.Trim(), ledatabase.EditValue.ToString().Trim(), "DB", txtDBUser.Text.Trim(), False)
+                        databasepath = getDBPath(txtInstanceName.Text.Trim(), txtpwd.Text.Trim(), ledatabase.EditValue.ToString().Trim(), "DB", txtDBUser.Text.Trim(), False)
+                        databasepath = databasepath.ToString().Substring(0, databasepath.ToString().LastIndexOf("\"))
+                        databasepath = databasepath.ToString().Substring(0, databasepath.ToString().LastIndexOf("\"))
+                        lblDocsLoc_summary.Text = "<b>" & databasepath & "</b>"
                     End If
 
                 ElseIf CType(e.Page, DevExpress.XtraWizard.WizardPage).Name = "wpdatabase" Then
@@ -305,8 +308,10 @@ Partial Public Class frmSetup
                     Return False
                 End If
                 If blnInstallDBbyUs = True Then
-                    ' The existing-data check runs only until a DVSB Data folder is found once.
-                    ' After that blnDocsExists skips it, even if the location changes.
+                    ' The existing-data check runs on every validation, so a changed location
+                    ' is checked again.
+                    blnDocsExists = False
+                    blnDBExists = False
                     If blnDocsExists = False Then 'first time 
                         Dim di As New DirectoryInfo(txtDocsLoc.Text & "\DVSB Data")
                         If di.Exists Then
@@ -329,7 +334,11 @@ Partial Public Class frmSetup
             End If
             Return True
         Catch ex As Exception
-            ' Any exception here blocks navigation without logging it.
+            ' Any exception here is logged and blocks navigation.
+            WriteLogServer(ex.ToString())
+            If show_error = True Then
+                MessageBox.Show(ex.ToString())
+            End If
             Return False
         End Try
     End Function
