@@ -35,6 +35,8 @@ Partial Public Class frmSetup
 			If chkSkipBackup.Checked = False Then
 				If rgDocsLocation.SelectedIndex = 1 Then
 					Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("backup_network", "True", RegistryValueKind.String)
+				Else
+					Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").DeleteValue("backup_network", False)
 				End If
 				Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("bkUserName", txtUserName.Text.Trim, RegistryValueKind.String)
 
@@ -75,8 +77,9 @@ Partial Public Class frmSetup
 					End If
 					' Every path through this method has already called CreateSubKey on this key,
 					' so OpenSubKey finds it here.
-					Dim rkey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True)
-					rkey.SetValue("schBackupLocation", txtBacupLocation.Text.Trim, RegistryValueKind.String)
+					Using rkey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True)
+						rkey.SetValue("schBackupLocation", txtBacupLocation.Text.Trim, RegistryValueKind.String)
+					End Using
 					Return True
 
 				ElseIf drvtyp = "4" Then
@@ -98,8 +101,9 @@ Partial Public Class frmSetup
 						txtBacupLocation.Text = ""
 						Return False
 					End If
-					Dim rkey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True)
-					rkey.SetValue("schBackupLocation", txtBacupLocation.Text.Trim, RegistryValueKind.String)
+					Using rkey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True)
+						rkey.SetValue("schBackupLocation", txtBacupLocation.Text.Trim, RegistryValueKind.String)
+					End Using
 					Return True
 				End If
 				Dim drvtyp = CStr(GetDriveType(txtBacupLocation.Text.ToString.Trim.Substring(0, 2)))
@@ -115,7 +119,7 @@ Partial Public Class frmSetup
 
 						' If UNCPath returns "\\srv\share", the text "Z:\Backups" becomes
 						' "\\srv\share\Backups".
-						txtBacupLocation.Text = unc & txtBacupLocation.Text.Substring(2)
+						txtBacupLocation.Text = unc & txtBacupLocation.Text.Trim.Substring(2)
 
 						If System.IO.Directory.Exists(txtBacupLocation.Text.Trim) = False Then
 							XtraMessageBox.Show(Message("SE23"), GalbeRio.ModMain.strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -125,8 +129,9 @@ Partial Public Class frmSetup
 						End If
 
 
-						Dim rkey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True)
-						rkey.SetValue("schBackupLocation", txtBacupLocation.Text.Trim, RegistryValueKind.String)
+						Using rkey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True)
+							rkey.SetValue("schBackupLocation", txtBacupLocation.Text.Trim, RegistryValueKind.String)
+						End Using
 						Return True
 					End If
 				ElseIf drvtyp = "3" Or drvtyp = "2" Then
@@ -152,16 +157,17 @@ Partial Public Class frmSetup
 	End Function
 	Public Function chkSchduleExist() As Boolean
 		Try
-			Dim ts As New TaskService()
-			Dim found As Task = ts.GetTask("MelranexSB Full Backup")
-			Dim found1 As Task = ts.GetTask("MelranexSB Incremental Backup")
-			' Either task alone counts as an existing schedule. If an exception occurs, the
-			' function falls through and returns the default False.
-			If found IsNot Nothing OrElse found1 IsNot Nothing Then
-				Return True
-			Else
-				Return False
-			End If
+			Using ts As New TaskService()
+				Dim found As Task = ts.GetTask("MelranexSB Full Backup")
+				Dim found1 As Task = ts.GetTask("MelranexSB Incremental Backup")
+				' Either task alone counts as an existing schedule. If an exception occurs, the
+				' function falls through and returns the default False.
+				If found IsNot Nothing OrElse found1 IsNot Nothing Then
+					Return True
+				Else
+					Return False
+				End If
+			End Using
 		Catch exp As Exception
 			GalbeRio.ModMain.WriteLogServer(exp.ToString)
 			If GalbeRio.ModMain.show_error = True Then MessageBox.Show(exp.ToString)
