@@ -22,7 +22,7 @@ Public Class frmShowEForms
             gvForms.OptionsView.ShowHorizontalLines = DevExpress.Utils.DefaultBoolean.False
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -31,12 +31,13 @@ Public Class frmShowEForms
         Try
             Dim iFormid As String = CStr(gvForms.GetRowCellValue(gvForms.FocusedRowHandle, "FORMID"))
 
-            Dim frm As New frmEForm(iFormid)
+            Using frm As New frmEForm(iFormid)
 
-            ' Modal, so this list stays blocked until the form window closes.
-            frm.ShowDialog()
+                ' Modal, so this list stays blocked until the form window closes.
+                frm.ShowDialog()
+            End Using
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -48,11 +49,12 @@ Public Class frmShowEForms
         Try
             Dim iFormid As String = CStr(gvForms.GetRowCellValue(gvForms.FocusedRowHandle, "FORMID"))
 
-            Dim frm As New frmEForm(iFormid)
+            Using frm As New frmEForm(iFormid)
 
-            frm.ShowDialog()
+                frm.ShowDialog()
+            End Using
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
