@@ -24,6 +24,7 @@ Public Class frmSrvChangeLogon
     Dim oldLogon As String
 
     Private Declare Auto Function LogonUser Lib "advapi32.dll" (ByVal lpszUsername As String, ByVal lpszDomain As String, ByVal lpszPassword As String, ByVal dwLogonType As Integer, ByVal dwLogonProvider As Integer, ByRef phToken As IntPtr) As Boolean
+    Private Declare Function CloseHandle Lib "kernel32.dll" (ByVal hObject As IntPtr) As Boolean
 
     Public Sub New(ByVal serName As String, ByVal status As String)
         strSerName = serName
@@ -53,10 +54,11 @@ Public Class frmSrvChangeLogon
                 rgLocalAccount.SelectedIndex = 0
             Else
                 oldStatus = 1
-                ' This holds the console user's name, the same value that selecting index 1 writes
-                ' into txtLogonAs. An untouched dialog therefore compares equal in btnOK_Click.
-                oldLogon = WindowsIdentity.GetCurrent.Name.Replace("/", "\")
+                ' This holds the service's current account, which is written into txtLogonAs
+                ' after selecting index 1. An untouched dialog therefore compares equal in btnOK_Click.
+                oldLogon = getServiceLogon(strSerName)
                 rgLocalAccount.SelectedIndex = 1
+                txtLogonAs.Text = oldLogon
             End If
 
         Catch ex As Exception
@@ -79,15 +81,17 @@ Public Class frmSrvChangeLogon
                 Return False
             Else
                 Dim strName As String
+                Dim strDomain As String = Environment.UserDomainName
                 If txtLogonAs.Text.Trim.Contains("@") Then
-                    strName = txtLogonAs.Text.Trim.Substring(0, txtLogonAs.Text.Trim.IndexOf("@"))
+                    strName = txtLogonAs.Text.Trim
+                    strDomain = Nothing
                 ElseIf txtLogonAs.Text.Trim.Contains("\") Then
                     strName = txtLogonAs.Text.Trim.Substring(txtLogonAs.Text.Trim.IndexOf("\") + 1)
+                    strDomain = txtLogonAs.Text.Trim.Substring(0, txtLogonAs.Text.Trim.IndexOf("\"))
                 Else
                     strName = txtLogonAs.Text.Trim
                 End If
                 lg = IntPtr.Zero
-                Dim strDomain As String = Environment.UserDomainName
                 Dim strPWD As String = txtPwd.Text.Trim
                 'Receives the token that represents the logged-on user. You can use this token to impersonate the user by calling the WindowsIdentity.Impersonate method. 
                 'The returned token is associated with the sign-in session and you should call the CloseHandle method to release this handle when it is no longer needed.
@@ -103,6 +107,8 @@ Public Class frmSrvChangeLogon
                 MessageBox.Show(ex.ToString)
             End If
             Return False
+        Finally
+            If lg <> IntPtr.Zero Then CloseHandle(lg)
         End Try
     End Function
 
@@ -165,7 +171,11 @@ Public Class frmSrvChangeLogon
             If strSerName = "MelranexOCRSB" Then
                 ' The OCR service is touched only while the OCRService registry flag is set. If
                 ' the key is missing, the outer handler reports ER24.
-                If Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("OCRService") = False Then
+                Dim ocrFlag As Object
+                Using regKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server")
+                    ocrFlag = regKey.GetValue("OCRService")
+                End Using
+                If ocrFlag = False Then
                     Return False
                 Else
                     docsOCR.Refresh()
@@ -219,6 +229,7 @@ Public Class frmSrvChangeLogon
             ' Win32_Service.Change takes its arguments by position: slot 6 is StartName and slot 7
             ' is StartPassword. Slots left as Nothing keep the service's current setting.
             Dim parameters(11) As Object
+            Dim blnChangeFailed As Boolean = False
             If rgLocalAccount.SelectedIndex = 0 Then
                 Try
                     ' LocalSystem takes an empty password.
@@ -238,7 +249,7 @@ Public Class frmSrvChangeLogon
                     End If
                     XtraMessageBox.Show(Message("ER21") & " " & ex.Message, strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     WaitCursor()
-                    Return False
+                    blnChangeFailed = True
                 End Try
             End If
             If rgLocalAccount.SelectedIndex = 1 Then
@@ -254,7 +265,10 @@ Public Class frmSrvChangeLogon
                     End If
                     parameters(6) = txtLogonAs.Text.Trim
                     parameters(7) = txtPwd.Text.Trim
-                    services.InvokeMethod("Change", parameters)
+                    Dim rc As Object = services.InvokeMethod("Change", parameters)
+                    If Convert.ToUInt32(rc) <> 0 Then
+                        Throw New Exception("Win32_Service.Change returned " & Convert.ToUInt32(rc).ToString)
+                    End If
                 Catch ex As Exception
                     WriteLogServer(ex.ToString)
                     If show_error = True Then
@@ -262,7 +276,7 @@ Public Class frmSrvChangeLogon
                     End If
                     XtraMessageBox.Show(Message("ER20") & " " & ex.Message, strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     WaitCursor()
-                    Return False
+                    blnChangeFailed = True
                 End Try
 
             End If
@@ -311,6 +325,7 @@ Public Class frmSrvChangeLogon
                 WaitCursor()
                 Return False
             End Try
+            If blnChangeFailed Then Return False
         Catch ex As Exception
             WriteLogServer(ex.ToString)
             If show_error = True Then
