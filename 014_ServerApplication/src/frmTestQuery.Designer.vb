@@ -154,7 +154,7 @@ Partial Class frmTestQuery
         '
         resources.ApplyResources(Me, "$this")
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.CancelButton = Me.btnSave
+        Me.CancelButton = Me.btnCancel
         Me.Controls.Add(Me.LabelControl1)
         Me.Controls.Add(Me.btnCancel)
         Me.Controls.Add(Me.btnSave)
