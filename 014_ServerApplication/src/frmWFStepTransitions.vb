@@ -170,6 +170,7 @@ Public Class frmWFStepTransitions
             dtWF.Rows.InsertAt(row, 0)
             lkpNextWorkflow.Properties.DataSource = dtWF
             lkpNextWorkflow.Properties.PopulateColumns()
+            lkpNextWorkflow.Properties.Columns.Clear()
             lkpNextWorkflow.Properties.Columns.Add(New LookUpColumnInfo("WFID"))
             lkpNextWorkflow.Properties.Columns.Add(New LookUpColumnInfo("WFNAME"))
             'Sets column name which should be displayed the LookUpEdit control
