@@ -116,8 +116,10 @@ Partial Friend Class frmWatchFolderWizard
                             ' This row is added to the table before it is filled. The next line's
                             ' fields go into it. colnum was reset above, so each line starts at
                             ' column 0.
-                            drRow = ds_sampleindex.Tables(0).NewRow
-                            ds_sampleindex.Tables(0).Rows.Add(drRow)
+                            If Not MyReader.EndOfData Then
+                                drRow = ds_sampleindex.Tables(0).NewRow
+                                ds_sampleindex.Tables(0).Rows.Add(drRow)
+                            End If
                         Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException
                             WriteLogServer("Line " & ex.Message & "is not valid and will be skipped.")
                         End Try
