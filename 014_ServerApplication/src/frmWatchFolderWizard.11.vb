@@ -263,10 +263,15 @@ Partial Friend Class frmWatchFolderWizard
                     If fname <> "" Then
                         If dr.Contains(fname) Then
                             ' For example, watch folder "\\srv\share\Inbox" and value
-                            ' "D:\Export\Inbox\a.tif" give "D:\Export\Inbox". IndexOf takes the
-                            ' first occurrence, so a longer name earlier in the path, like
-                            ' "Inboxes", matches first.
-                            strcommonpath = dr.Substring(0, dr.IndexOf(fname) + fname.Length)
+                            ' "D:\Export\Inbox\a.tif" give "D:\Export\Inbox". A whole folder
+                            ' segment is preferred, so a longer name earlier in the path, like
+                            ' "Inboxes", does not match first.
+                            Dim segidx As Integer = dr.IndexOf("\" & fname & "\")
+                            If segidx >= 0 Then
+                                strcommonpath = dr.Substring(0, segidx + 1 + fname.Length)
+                            Else
+                                strcommonpath = dr.Substring(0, dr.IndexOf(fname) + fname.Length)
+                            End If
                         Else
                             Dim di As New IO.DirectoryInfo(strwatchfolder)
                             ' This reads the disk and throws if the watch folder does not exist.
