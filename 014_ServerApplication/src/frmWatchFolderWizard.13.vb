@@ -78,6 +78,7 @@ Partial Class frmWatchFolderWizard
                     Next
                 End If
             End If
+            frm_prp.Dispose()
 
         Catch exp As Exception
             WriteLogServer(exp.ToString)
