@@ -98,6 +98,7 @@ Partial Friend Class frmWatchFolderWizard
                 lkpFileformat.Properties.PopulateColumns()
 
                 With lkpFileformat
+                    .Properties.Columns.Clear()
                     .Properties.Columns.Add(New DevExpress.XtraEditors.Controls.LookUpColumnInfo("FILEFORMAT_REG"))
                     .Properties.Columns.Add(New DevExpress.XtraEditors.Controls.LookUpColumnInfo("FILEFORMAT_ENG"))
 
