@@ -338,7 +338,7 @@ Partial Friend Class frmWatchFolderWizard
 
                     txtcapturedpath.Text = dsMaster.Tables(0).Rows(0).Item("CAPTUREDPATHTOREPLACE").ToString()
                     ' An empty filter shows the grey italic placeholder text instead of a value.
-                    If dsMaster.Tables(0).Rows(0).Item("FILTEREXTENSION").ToString() Is "" Then
+                    If dsMaster.Tables(0).Rows(0).Item("FILTEREXTENSION").ToString() = "" Then
                         txtfilter.Text = My.Resources.WatchFolder_FileExtension
                         txtfilter.Font = New Font("Verdana", 8.25!, FontStyle.Italic, GraphicsUnit.Point, CType(0, Byte))
                         txtfilter.ForeColor = System.Drawing.Color.LightGray
