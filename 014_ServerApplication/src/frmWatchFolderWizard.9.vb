@@ -258,7 +258,8 @@ Partial Friend Class frmWatchFolderWizard
                 Dim str1 = ""
                 Dim this_value As String
                 For Each this_value In this_split_values
-                    If this_value.Trim <> "" And Not this_value = "." Then
+                    this_value = this_value.Trim
+                    If this_value <> "" And Not this_value = "." Then
                         If this_value.StartsWith(".") Then
                             If str1 = "" Then
                                 str1 = this_value & ","
@@ -302,8 +303,8 @@ Partial Friend Class frmWatchFolderWizard
 
         Try
 
-            ' The links are cleared first so that repeated calls do not stack duplicate entries.
-            BarSubIndex.ItemLinks.Clear()
+            ' The earlier items are released first so that repeated calls do not stack duplicate entries.
+            ClearIndexMenuItems(BarSubIndex)
 
             For Each strItem As String In cmbFieldNames.Properties.Items
 
@@ -403,6 +404,20 @@ Partial Friend Class frmWatchFolderWizard
     End Sub
 
 
+    Private Sub ClearIndexMenuItems(ByVal container As BarSubItem)
+        Dim items As New List(Of BarItem)
+        For Each lnk As BarItemLink In container.ItemLinks
+            items.Add(lnk.Item)
+        Next
+        container.ItemLinks.Clear()
+        For Each itm As BarItem In items
+            If TypeOf itm Is BarSubItem Then ClearIndexMenuItems(DirectCast(itm, BarSubItem))
+            RemoveHandler itm.ItemClick, AddressOf barbtnitem_itemclick
+            BarManager1.Items.Remove(itm)
+            itm.Dispose()
+        Next
+    End Sub
+
     Private Sub barbtnitem_itemclick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
         Try
 
@@ -477,7 +492,7 @@ Partial Friend Class frmWatchFolderWizard
                     End If
 
                     ' The naming menu is rebuilt so that it reflects the newly chosen file.
-                    BarSubIndex.ClearLinks()
+                    ClearIndexMenuItems(BarSubIndex)
                     addmenus_BarSubIndex()
                 End If
 
@@ -534,6 +549,7 @@ Partial Friend Class frmWatchFolderWizard
             Return tmpTable
 
         Catch ex As Exception
+            WriteLogServer(ex.ToString)
             Return Nothing
         End Try
 
