@@ -76,7 +76,7 @@ Partial Module MainModule
     Public Function ADUserAuthentication(ByVal UNAME As String, ByVal UPWD As String) As Boolean
 
         Dim ds As DataSet = New DataSet
-        Dim objRootDSEy As System.DirectoryServices.DirectoryEntry
+        Dim objRootDSEy As System.DirectoryServices.DirectoryEntry = Nothing
         Dim mySearcher As DirectorySearcher
         Try
             Dim sStrForBaseDN As String = ""
@@ -105,6 +105,8 @@ Partial Module MainModule
         Catch ex As Exception
             Call WriteLogServer(ex.ToString)
             Return False
+        Finally
+            If objRootDSEy IsNot Nothing Then objRootDSEy.Dispose()
         End Try
     End Function
     Public Function CheckPropertyValue(ByVal strVal As String) As Boolean
@@ -131,6 +133,7 @@ Partial Module MainModule
         Catch ex As Exception
             WriteLogServer(ex.ToString)
             If show_error Then MessageBox.Show(ex.ToString)
+            Throw
         Finally
             ' -1 is treated as an empty table, so the first ID is 1. Otherwise the result is the
             ' current maximum plus one: a maximum of 41 gives 42.
@@ -195,14 +198,17 @@ Partial Module MainModule
                 ' is touched only when blnSQLhandleByUS is True, and only started, never stopped,
                 ' here.
                 sqlBrowser = New ServiceController("SQLBrowser")
-                sqlBrowser.Refresh()
-                If sqlBrowser.Status = ServiceControllerStatus.Stopped Then
-                    sqlBrowser.Start()
-                    ' WaitForStatus without a timeout blocks until the service reports Running, so
-                    ' a service that never starts leaves the caller waiting.
-                    sqlBrowser.WaitForStatus(ServiceControllerStatus.Running)
-                End If
-                sqlBrowser.Dispose()
+                Try
+                    sqlBrowser.Refresh()
+                    If sqlBrowser.Status = ServiceControllerStatus.Stopped Then
+                        sqlBrowser.Start()
+                        ' WaitForStatus without a timeout blocks until the service reports Running, so
+                        ' a service that never starts leaves the caller waiting.
+                        sqlBrowser.WaitForStatus(ServiceControllerStatus.Running)
+                    End If
+                Finally
+                    sqlBrowser.Dispose()
+                End Try
             End If
         Catch ex As Exception
             WriteLogServer(ex.ToString)
@@ -212,6 +218,7 @@ Partial Module MainModule
     Public Sub RestartFullText(Optional ByVal status As String = "RESTART")
         Try
             If blnSQLhandleByUS Then
+                If docsFullText IsNot Nothing Then docsFullText.Dispose()
                 docsFullText = New ServiceController("MSSQLFDLauncher$MELRANEX")
                 ' SpinWait(1000) spins for 1000 iterations, not 1000 ms, so it pauses far less
                 ' than the Sleep(1000) calls elsewhere.
@@ -263,14 +270,14 @@ Partial Module MainModule
                     ' OCR is started only when the registry value OCRService converts to True.
                     ' RestartOCRService is set to TRUE whether or not OCR is enabled. If the key
                     ' is absent, OpenSubKey returns Nothing and the call throws into the Catch.
-                    If Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRService") = True Then
+                    If GetServerSetting("OCRService") = True Then
                         docsOCR.Refresh()
                         If docsOCR.Status = ServiceControllerStatus.Stopped Then
                             docsOCR.Start()
                             docsOCR.WaitForStatus(ServiceControllerStatus.Running)
                         End If
                     End If
-                    Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("RestartOCRService", "TRUE")
+                    SetServerSetting("RestartOCRService", "TRUE")
 
                 Case Service.SQL_Server
                     If blnSQLhandleByUS Then
@@ -316,14 +323,14 @@ Partial Module MainModule
                         docsFileServer.WaitForStatus(ServiceControllerStatus.Running)
                     End If
 
-                    If Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRService") = True Then
+                    If GetServerSetting("OCRService") = True Then
                         docsOCR.Refresh()
                         If docsOCR.Status = ServiceControllerStatus.Stopped Then
                             docsOCR.Start()
                             docsOCR.WaitForStatus(ServiceControllerStatus.Running)
                         End If
                     End If
-                    Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("RestartOCRService", "TRUE")
+                    SetServerSetting("RestartOCRService", "TRUE")
 
                     docsMISC.Refresh()
                     If docsMISC.Status = ServiceControllerStatus.Stopped Then
@@ -360,7 +367,7 @@ Partial Module MainModule
             WriteLogServer(ex.ToString)
             If show_error Then MessageBox.Show(ex.ToString)
         Finally
-            Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("SendServiceAlert", "TRUE")
+            SetServerSetting("SendServiceAlert", "TRUE")
         End Try
     End Sub
     ''' <summary>
@@ -398,13 +405,13 @@ Partial Module MainModule
                 ' runs its queries through objDB.
                 Call clearConnection()
             End If
-            If blnMainModule = False Then
+            If blnMainModule = False And (intIndex = Service.SQL_Server Or intIndex = Service.All) Then
                 ' When blnMainModule is True, objDB stays open so the caller can keep using it.
                 If blnSQLhandleByUS Then objDB.Dispose()
             End If
             ' SendServiceAlert stays FALSE while services are stopped here. Start_Service sets it
             ' back to TRUE in its Finally block, so a failed start still restores it.
-            Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("SendServiceAlert", "FALSE")
+            SetServerSetting("SendServiceAlert", "FALSE")
 
             Select Case intIndex
                 Case Service.FileServer
@@ -423,14 +430,14 @@ Partial Module MainModule
                     End If
                 Case Service.OCRService
                     Threading.Thread.SpinWait(1000)
-                    If Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRService") = True Then
+                    If GetServerSetting("OCRService") = True Then
                         docsOCR.Refresh()
                         If docsOCR.Status = ServiceControllerStatus.Running Then
                             docsOCR.Stop()
                             docsOCR.WaitForStatus(ServiceControllerStatus.Stopped)
                         End If
                     End If
-                    Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("RestartOCRService", "FALSE")
+                    SetServerSetting("RestartOCRService", "FALSE")
 
                 Case Service.SQL_Server
                     Threading.Thread.SpinWait(1000)
@@ -477,7 +484,7 @@ Partial Module MainModule
                         End If
                     End If
 
-                    If Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRService") = True Then
+                    If GetServerSetting("OCRService") = True Then
                         Threading.Thread.SpinWait(1000)
                         docsOCR.Refresh()
                         If docsOCR.Status = ServiceControllerStatus.Running Then
@@ -507,7 +514,7 @@ Partial Module MainModule
                         docsEmailCap.WaitForStatus(ServiceControllerStatus.Stopped)
                     End If
 
-                    Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("RestartOCRService", "FALSE")
+                    SetServerSetting("RestartOCRService", "FALSE")
 
             End Select
 
@@ -529,14 +536,14 @@ Partial Module MainModule
     Public Function DateDifference(ByVal dtStart As DateTime) As String
         Dim results As String
         Try
-            Dim hours As Long = DateDiff(DateInterval.Hour, dtStart, Now)
+            Dim hours As Long = DateDiff(DateInterval.Second, dtStart, Now) \ 3600
             Dim MinAdd As DateTime
             Dim Minutes As Long
             Dim seconds As Long
-            If hours > 0 Then
+            If hours >= 0 Then
                 MinAdd = DateAdd(DateInterval.Hour, hours, dtStart)
-                Minutes = DateDiff(DateInterval.Minute, MinAdd, Now)
-                If Minutes > 0 Then
+                Minutes = DateDiff(DateInterval.Second, MinAdd, Now) \ 60
+                If Minutes >= 0 Then
                     MinAdd = DateAdd(DateInterval.Minute, Minutes, MinAdd)
                     seconds = DateDiff(DateInterval.Second, MinAdd, Date.Now)
                 End If
@@ -567,6 +574,16 @@ Partial Module MainModule
             WriteLogServer(ex.ToString)
             If show_error Then MessageBox.Show(ex.ToString)
         End Try
+    End Sub
+    Private Function GetServerSetting(ByVal name As String) As Object
+        Using key As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True)
+            Return key.GetValue(name)
+        End Using
+    End Function
+    Private Sub SetServerSetting(ByVal name As String, ByVal value As Object)
+        Using key As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True)
+            key.SetValue(name, value)
+        End Using
     End Sub
 
 End Module
