@@ -33,7 +33,7 @@ Module modBrowseFolder
         Try
             Dim iNull As Short
             Dim lpIDList As Integer
-            Dim sBuffer As String
+            Dim sBuffer As String = ""
             Dim udtBI As BrowseInfo
 
             With udtBI
@@ -104,6 +104,8 @@ BrowseForFolder_Exit:
             BrowseForFolder123 = sBuffer
 
         Catch ex As Exception
+            System.Windows.Forms.Cursor.Current = Cursors.Default
+            Throw
         End Try
 
     End Function
