@@ -63,11 +63,14 @@ Public Class frmUserInformation
             End If
 
             domainName = Environment.UserDomainName()
-            password = Me.txtPassword.Text.Trim()
+            password = Me.txtPassword.Text
 
             ' Logon type 2 is interactive and provider 0 is the default provider; only the
             ' returned success flag is used.
             Ret = LogonUser(userName, domainName, password, 2, 0, token)
+            If Ret Then
+                CloseHandle(token)
+            End If
 
             ' On failure the dialog stays open so the password can be entered again.
             If Not Ret Then
@@ -109,6 +112,9 @@ Public Class frmUserInformation
     ByVal dwLogonType As Integer, _
     ByVal dwLogonProvider As Integer, _
     ByRef phToken As IntPtr) As Boolean
+
+    Private Declare Auto Function CloseHandle Lib "kernel32.dll" _
+    (ByVal hObject As IntPtr) As Boolean
 
 
 
