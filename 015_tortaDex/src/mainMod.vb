@@ -199,7 +199,8 @@ Partial Module mainMod
                         cmd = New SqlClient.SqlCommand
                         cmd.CommandText = cmdString
                         cmd.Connection = conn
-                        cmd.Parameters.Add("@WEBXML", SqlDbType.VarBinary, byteBuffer.Length).Value = byteBuffer
+                        Dim xmlBytes As Byte() = File.ReadAllBytes(Application.StartupPath & "\EvlaVia.xml")
+                        cmd.Parameters.Add("@WEBXML", SqlDbType.VarBinary, xmlBytes.Length).Value = xmlBytes
                         cmd.ExecuteNonQuery()
                         WriteLogServer("Setting Web xml updated successfully")
 
@@ -251,7 +252,8 @@ Partial Module mainMod
                     cmd = New SqlClient.SqlCommand
                     cmd.CommandText = cmdString
                     cmd.Connection = conn
-                    cmd.Parameters.Add("@WEBXML", SqlDbType.VarBinary, byteBuffer.Length).Value = byteBuffer
+                    Dim xmlBytes As Byte() = File.ReadAllBytes(Application.StartupPath & "\EvlaVia.xml")
+                    cmd.Parameters.Add("@WEBXML", SqlDbType.VarBinary, xmlBytes.Length).Value = xmlBytes
                     cmd.ExecuteNonQuery()
                     WriteLogServer("Setting Web xml updated successfully")
 
@@ -374,15 +376,17 @@ Partial Module mainMod
                         WriteLogServer("Error in executing Database script v" & arrBuiltVersion(i) & vbCr & vbLf & ex.ToString)
                         ShowUpdateLog()
                     End Try
-                    srv.ConnectionContext.CommitTransaction()
-                    WriteLogServer("Commit Transaction" & "v" & arrBuiltVersion(i))
+                    If CInt(srv.ConnectionContext.ExecuteScalar("SELECT @@TRANCOUNT")) > 0 Then
+                        srv.ConnectionContext.CommitTransaction()
+                        WriteLogServer("Commit Transaction" & "v" & arrBuiltVersion(i))
+                    End If
 
                 End If
 
                 Select Case arrBuiltVersion(i)
                     Case "4.0.1319", "4.5.0515", "5.1.1215", "5.5.0726"
                         If UpdateUserXML(arrBuiltVersion(i)) = False Then
-                            srv.ConnectionContext.RollBackTransaction()
+                            If CInt(srv.ConnectionContext.ExecuteScalar("SELECT @@TRANCOUNT")) > 0 Then srv.ConnectionContext.RollBackTransaction()
                             WriteLogServer("User XML Update failed")
                             ShowUpdateLog()
                         End If
