@@ -88,6 +88,7 @@ Public Class dvUserDefaults
                 Me.lnkResetLoad.Tag = "Reset"
                 ' Going back to index 0 reloads defaults and drops unsaved grid edits. Switching
                 ' to index 1 keeps the current object, so those edits carry into Apply.
+                If objUser IsNot Nothing Then objUser.Dispose()
                 objUser = New JalraVex.MelranexUserSettings.UserSettings("UR0000", ControlUseAt)
                 objUser.GetAllSettings(JalraVex.MelranexUserSettings.UserSettings.ValueType.DefaultValue)
                 prpUserDefaults.SelectedObject = objUser
@@ -147,7 +148,7 @@ Public Class dvUserDefaults
         Try
             ' Loading replaces the grid's object with the chosen user's or group's settings.
             If lnkResetLoad.Tag = "LoadFrom" Then
-                Dim frm As New frmSelectUser
+                Using frm As New frmSelectUser
                 If frm.ShowDialog(Me) = DialogResult.OK Then
                     objUser.Dispose()
                     objUser = New JalraVex.MelranexUserSettings.UserSettings(frm.SelectedUserID, ControlUseAt)
@@ -166,6 +167,7 @@ Public Class dvUserDefaults
                     dvAttachUsers.ClearAttachment()
                     dvAttachUsers.AddListItem(Val, frm.SelectedUserID, "")
                 End If
+                End Using
             ElseIf lnkResetLoad.Tag = "Reset" Then
                 If XtraMessageBox.Show(Me, My.Resources.Resources.M2, strGalbeRioTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                     objUser.Dispose()
@@ -261,6 +263,7 @@ Public Class dvUserDefaults
                 End If
             End If
         Catch ex As Exception
+            XtraMessageBox.Show(Me, ex.Message, strGalbeRioTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
             If ControlUseAt = UseAt.Client Then
                 WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
