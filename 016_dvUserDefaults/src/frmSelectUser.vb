@@ -60,7 +60,7 @@ Public Class frmSelectUser
             ' Text starts 16 pixels in, leaving room for the 16x16 icon drawn at the cell's left
             ' edge.
             Dim rectCellText As RectangleF = New RectangleF(e.Bounds.X + 16, e.Bounds.Y, e.Bounds.Width - 16, e.Bounds.Height)
-            Dim strFormat As StringFormat = New StringFormat
+            Using strFormat As StringFormat = New StringFormat
             strFormat.FormatFlags = StringFormatFlags.NoWrap
             strFormat.Trimming = StringTrimming.EllipsisCharacter
             If e.Column.FieldName = "ATTACHMENTNAME" Then
@@ -78,6 +78,7 @@ Public Class frmSelectUser
                 End If
                 e.Handled = True
             End If
+            End Using
         Catch ex As Exception
             Select Case _controlUseAt
                 Case UseAt.Client

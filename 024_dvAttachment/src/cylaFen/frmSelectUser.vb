@@ -113,7 +113,8 @@ Public Class frmSelectUser
             ' The Int16 counter overflows past 32,767 rows. The exception is logged and -1 is
             ' returned.
             For nLoop As Int16 = 0 To gvUser.RowCount - 1
-                If gvUser.GetRowCellValue(nLoop, "FLG") = True Then
+                ' A WR0005 row that may not be ticked counts as ticked, so the header still clears all.
+                If gvUser.GetRowCellValue(nLoop, "FLG") = True OrElse (Not Me.IsTriggeredByUser AndAlso gvUser.GetRowCellValue(nLoop, "ATTACHMENTID").ToString = "WR0005") Then
                     nCount += 1
                 End If
             Next
