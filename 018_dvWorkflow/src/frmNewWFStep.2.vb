@@ -71,7 +71,7 @@ Partial Public Class frmNewWFStep
     Private Sub FillCondition(idxType As IndexDataType)
         Try
             Dim dtCons As New DataTable
-            dtCons.Columns.Add("ID")
+            dtCons.Columns.Add("ID", GetType(Integer))
             dtCons.Columns.Add("CONDITIONNAME")
             Dim drCondition As DataRow
             ' Any other index data type gets no rows, so the lookup is left empty.
