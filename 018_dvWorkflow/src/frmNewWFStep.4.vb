@@ -50,7 +50,8 @@ Partial Public Class frmNewWFStep
                 If dvAttachParticipants.ItemCount = 0 Then
 
                     ' Collects the TRANSID of every transition in the workflow that moves to this
-                    ' step.
+                    ' step; a step that moves through one of them automatically in NextTransition
+                    ' mode has no user to pick this step's participants, so it blocks the save.
                     Dim transLinkWithSteps As New List(Of String)
 
                     For Each objWFsteps4 As WFSteps In objWF.Steps
@@ -63,7 +64,7 @@ Partial Public Class frmNewWFStep
 
                     Dim transLinkSteps =
                         From u In objWF.Steps
-                        Where transLinkWithSteps.Contains(u.STEPID)
+                        Where transLinkWithSteps.Contains(u.AUTOTRANSTO) And u.ENABLEAUTOTRANSITION And u.AUTOTRANSMODE = AutomaticTransitionMode.NextTransition
                         Select u.STEPID
 
                     ' The loop only tests whether the query yields any item. It warns with W47 and
@@ -110,7 +111,7 @@ Partial Public Class frmNewWFStep
                     If txtIndexValue.Text.Trim = "" Then
                         XtraMessageBox.Show(Me, Message("W9A"), GalbeRio.ModMain.strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                         tcMain.SelectedTabPageIndex = 2
-                        lkpIndex.Focus()
+                        txtIndexValue.Focus()
                         Exit Sub
                     End If
                 End If
