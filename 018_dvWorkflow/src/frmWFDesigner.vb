@@ -347,11 +347,10 @@ Public Class frmWFDesigner
                         ' can still be saved after it leaves STEPTRANSITIONS.
                         objWFTrans.TRANSTYPE = "D" : objStep.DELETEDSTEPTRANSITIONS.Add(objWFTrans)
                         ' Later transitions are renumbered to close the gap; for example, with
-                        ' orders 1,2,3,4 and 2 deleted, 3 becomes 2 and 4 becomes 3. Numbers are
-                        ' handed out in list order, so the result matches only when later items
-                        ' are visited in ascending ORDERNO.
+                        ' orders 1,2,3,4 and 2 deleted, 3 becomes 2 and 4 becomes 3. Items are
+                        ' visited in ascending ORDERNO, so numbers are handed out in that order.
                         Dim init As Int16 = objWFTrans.ORDERNO
-                        For Each objTrans As JalraVex.MelranexWorkflow.WFStepTransitions In objStep.STEPTRANSITIONS
+                        For Each objTrans As JalraVex.MelranexWorkflow.WFStepTransitions In objStep.STEPTRANSITIONS.OrderBy(Function(t) t.ORDERNO).ToList()
                             If objTrans.ORDERNO > init Then
                                 objTrans.ORDERNO = init : objTrans.TRANSTYPE = IIf(objTrans.TRANSTYPE = "X", "E", objTrans.TRANSTYPE) : init += 1
                             End If
@@ -666,7 +665,7 @@ Public Class frmWFDesigner
                 ' Renumbering works as for transitions; for example, deleting step 1 of 1..4 turns
                 ' 2,3,4 into 1,2,3. The old step 2 then becomes what GetInitiateStep returns.
                 Dim init As Int16 = objStepToDelete.ORDERNO
-                For Each objStep As JalraVex.MelranexWorkflow.WFSteps In objWF.Steps
+                For Each objStep As JalraVex.MelranexWorkflow.WFSteps In objWF.Steps.OrderBy(Function(m) m.ORDERNO).ToList()
                     If objStep.ORDERNO > init Then
                         objStep.ORDERNO = init : objStep.TRANSTYPE = IIf(objStep.TRANSTYPE = "X", "E", objStep.TRANSTYPE) : init += 1
                     End If
