@@ -175,7 +175,7 @@ Public Class frmWFStepTransitions
             tbl.Rows.InsertAt(rw, 0)
 
             lkpNextWorkflow.Properties.DataSource = tbl
-            lkpNextWorkflow.Properties.PopulateColumns()
+            lkpNextWorkflow.Properties.Columns.Clear()
             lkpNextWorkflow.Properties.Columns.Add(New LookUpColumnInfo("WFID"))
             lkpNextWorkflow.Properties.Columns.Add(New LookUpColumnInfo("WFNAME"))
             lkpNextWorkflow.Properties.DisplayMember = "WFNAME"
