@@ -29,10 +29,11 @@ Public Module mainmodule
     Public Sub OpenConnection(ByVal ConnectionString As String)
         Try
             If ConnectionString <> "" Then
-                ' Any previous connection is closed first so objDB never holds two. An empty
-                ' string keeps the current connection.
+                ' Any previous connection is closed before objDB takes the new one, so objDB never
+                ' holds two. An empty string keeps the current connection.
+                Dim newDB As clsSQLDBOperation = New clsSQLDBOperation(ConnectionString)
                 CloseConnection()
-                objDB = New clsSQLDBOperation(ConnectionString)
+                objDB = newDB
             End If
         Catch ex As Exception
             ' Errors go to the client or server log as set by _controlUseAt, which defaults to
