@@ -409,7 +409,7 @@ Public Class EmailAlert
         Try
             ' The LightGray colour marks placeholder text, so focusing the box clears it for
             ' typing.
-            If Me.txtTO.ForeColor = Color.LightGray Or emailsetup.txtSender.Text = My.Resources.frmServer_txtTO_Text Then
+            If Me.txtTO.ForeColor = Color.LightGray Or Me.txtTO.Text = My.Resources.frmServer_txtTO_Text Then
                 Me.txtTO.Text = ""
                 Me.txtTO.Font = New Font("Verdana", 8.25!, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
                 Me.txtTO.ForeColor = Color.Black
@@ -450,6 +450,7 @@ Public Class EmailAlert
         frm.CtrlEmailLog1.Userid = strUserId
 
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     Private Sub EmailAlert_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -498,8 +499,11 @@ Public Class EmailAlert
                 e.Cancel = True
                 Exit Sub
             End If
-            UpdateAlertFlag("EMAILCHECKFREQ", Me.txtEmailCheckFreq.Text.Trim(), DBNull.Value)
-            Call RefreshEmailAlertFlags()
+            If UpdateAlertFlag("EMAILCHECKFREQ", Me.txtEmailCheckFreq.Text.Trim(), DBNull.Value) = False Then
+                MsgBoxAlias.Show(Message("EA8"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Else
+                Call RefreshEmailAlertFlags()
+            End If
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
                 GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
