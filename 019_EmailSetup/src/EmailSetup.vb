@@ -373,7 +373,7 @@ Public Class EmailSetup
     ''' </summary>
     Private Function SendEmail(sendtoemail As String, emailBody As String)
         Try
-            Dim emailMsg As New System.Net.Mail.MailMessage()
+            Using emailMsg As New System.Net.Mail.MailMessage()
 
             ' With on-behalf disabled, From, Sender and Reply-To all use the SMTP account.
             ' Otherwise From and Reply-To use the configured sender, and the Sender header names
@@ -405,7 +405,7 @@ Public Class EmailSetup
 
             emailMsg.Body = emailBody
 
-            Dim SMTPServer As New System.Net.Mail.SmtpClient
+            Using SMTPServer As New System.Net.Mail.SmtpClient
             SMTPServer.Host = txtSMTPName.Text
             SMTPServer.Credentials = New System.Net.NetworkCredential(txtSMTPUserName.Text, txtSMTPPwd.Text)
             ' ValidSMTPSettings has already required non-empty numeric text before this point.
@@ -416,6 +416,8 @@ Public Class EmailSetup
             emailMsg.IsBodyHtml = True
             SMTPServer.Send(emailMsg)
             emailMsg.Dispose()
+            End Using
+            End Using
             Return ""
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
@@ -491,8 +493,14 @@ Public Class EmailSetup
                     If Not connection.SendEmail(mm) Then
                         '   Log "Invalid Credentials" error and start Authorisation flow if required.
                         If Not connection.LastSmtpStatus = 535 Then
-                            WriteLogServer(connection.LastErrorText)
+                            If _controlUseAt = UseAt.Client Then
+                                WriteLog(connection.LastErrorText)
+                            ElseIf _controlUseAt = UseAt.Server Then
+                                WriteLogServer(connection.LastErrorText)
+                            End If
                             XtraMessageBox.Show(Message("EA20") & vbCrLf & connection.LastErrorText, strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            connection.Dispose()
+                            fRecipient.Dispose()
                             Exit Sub
                         End If
                         '   Access token expired and refresh token is used to get new Access token
@@ -507,6 +515,9 @@ Public Class EmailSetup
                             ' This clears only the in-memory flag. A later save then stores
                             ' OAUTH2CONNECTED as false.
                             SMTPSettings.OAuth2Connected = False
+                            connection.Dispose()
+                            oauth2.Dispose()
+                            fRecipient.Dispose()
                             Exit Sub
                         End If
                         ' The refreshed tokens are written back into the JSON so that OAuth2Data
@@ -523,6 +534,7 @@ Public Class EmailSetup
                             SMTPSettings.OAuth2Connected = False
                             connection.Dispose()
                             oauth2.Dispose()
+                            fRecipient.Dispose()
                             Exit Sub
                         End If
                         Dim success_ As Boolean = connection.CloseSmtpConnection()
@@ -532,6 +544,10 @@ Public Class EmailSetup
                         oauth2.Dispose()
                     Else
                         XtraMessageBox.Show(Message("EA13"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        connection.CloseSmtpConnection()
+                        connection.Dispose()
+                        mm.Dispose()
+                        fRecipient.Dispose()
                         Exit Sub
                     End If
                     connection.Dispose()
@@ -795,7 +811,7 @@ Public Class EmailSetup
                 Else
                     ' The return values of these writes are not checked. The panel switches to the
                     ' disconnected state either way.
-                    UpdateAlertFlag("OAUTH2DATA", SMTPSettings.OAuth2Data, DBNull.Value)
+                    UpdateAlertFlag("OAUTH2DATA", String.Empty, DBNull.Value)
                     UpdateAlertFlag("OAUTH2CONNECTED", "false", DBNull.Value)
                     SMTPSettings.OAuth2Data = String.Empty
                     SMTPSettings.OAuth2Connected = False
@@ -854,6 +870,7 @@ Public Class EmailSetup
             Dim url As String = http.StartAuth()
             If (http.LastMethodSuccess = False) Then
                 System.Windows.Forms.MessageBox.Show(http.LastErrorText)
+                http.Dispose()
                 Exit Sub
             End If
             ' login_hint pre-fills the sign-in page with the SMTP user name.
