@@ -52,11 +52,12 @@ Public Class dvListExportas
     End Sub
 
     Private Sub GridExport(gdPrint As DevExpress.XtraGrid.GridControl, ExportType As ExportType)
+        Dim ps As DevExpress.XtraPrinting.PrintingSystem = Nothing
+        Dim sf As SaveFileDialog = Nothing
         Try
             ' A null GrdPrint or a MainView that is not a GridView throws here and is handled by
             ' the Catch below.
             Dim View As DevExpress.XtraGrid.Views.Grid.GridView = CType(gdPrint.MainView, DevExpress.XtraGrid.Views.Grid.GridView)
-            Dim ps As DevExpress.XtraPrinting.PrintingSystem
             Dim sDEFExportFileName As String
             Dim sExportType As String
             Dim sFilter As String
@@ -122,7 +123,7 @@ Public Class dvListExportas
                     sFilter = "XML Files|*.xml"
             End Select
             Dim overWrite = False
-            Dim sf = New SaveFileDialog()
+            sf = New SaveFileDialog()
             sf.DefaultExt = sExportType
             sf.Filter = sFilter
             sf.FileName = sDEFExportFileName
@@ -135,7 +136,7 @@ Public Class dvListExportas
                 ' The overwrite prompt appears only when the chosen path already exists; if the
                 ' user declines, nothing is exported and no completion message is shown.
                 If System.IO.File.Exists(sFileName) Then
-                    If XtraMessageBox.Show(String.Format(My.Resources.M1, sDEFExportFileName), strDVTitleClient, System.Windows.Forms.MessageBoxButtons.YesNo, System.Windows.Forms.MessageBoxIcon.Question) = DialogResult.Yes Then
+                    If XtraMessageBox.Show(String.Format(My.Resources.M1, sFileName), strDVTitleClient, System.Windows.Forms.MessageBoxButtons.YesNo, System.Windows.Forms.MessageBoxIcon.Question) = DialogResult.Yes Then
                         overWrite = True
                     Else
                         Exit Sub
@@ -217,6 +218,12 @@ Public Class dvListExportas
             End If
             WriteLog(ex.ToString)
             If show_error Then MessageBox.Show(ex.ToString)
+        Finally
+            If sf IsNot Nothing Then sf.Dispose()
+            If ps IsNot Nothing AndAlso Not ExportType = ExportType.Report Then
+                ps.PreviewFormEx.Dispose()
+                ps.Dispose()
+            End If
         End Try
     End Sub
 
