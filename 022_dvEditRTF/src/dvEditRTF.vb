@@ -226,15 +226,17 @@ Partial Public Class dvEditRTF
             ' The file stream is opened before any state changes, so if it fails then FileID,
             ' FileName and the mode stay as they were.
             Dim fs As New clsFileStream(FileID)
+            EnableAutoSave = False
             Me.FileID = FileID
             Me.FileName = FileName
             DocMode = DocumentMode.EditDocument
             EnableDisableButton()
             rtfViewer.BeginUpdate()
+            Try
             ' GetExtension keeps the dot and ToUpper makes the match case-insensitive, so
             ' "notes.Docx" matches ".DOCX". The format chosen here is reused by every later save,
             ' so the file is written back in the format it was read from. An extension not listed
-            ' loads nothing, leaves DocumentFormat as it was and still starts autosave.
+            ' loads nothing, clears the editor, leaves DocumentFormat as it was and leaves autosave off.
             Select Case IO.Path.GetExtension(FileName).ToUpper(Cl_En)
                 Case ".RTF"
                     rtfViewer.LoadDocument(fs.FileMemoryStream, DevExpress.XtraRichEdit.DocumentFormat.Rtf)
@@ -267,9 +269,15 @@ Partial Public Class dvEditRTF
                 Case ".TXT", ".LOG", ".INI", ".SQL", ".CONFIG", ".XML"
                     rtfViewer.LoadDocument(fs.FileMemoryStream, DevExpress.XtraRichEdit.DocumentFormat.PlainText)
                     DocumentFormat = DevExpress.XtraRichEdit.DocumentFormat.PlainText
+
+                Case Else
+                    rtfViewer.CreateNewDocument(False)
+                    Exit Sub
             End Select
 
-            rtfViewer.EndUpdate()
+            Finally
+                rtfViewer.EndUpdate()
+            End Try
             EnableAutoSave = True
         Catch ex As Exception
             WriteLogError(LogLocation.File, ex)
