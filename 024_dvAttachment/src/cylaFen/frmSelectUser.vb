@@ -62,7 +62,7 @@ Public Class frmSelectUser
             ' The text starts 16 px in, leaving room for the 16x16 icon drawn at the left edge of
             ' the cell.
             Dim rect As New RectangleF(e.Bounds.X + 16, e.Bounds.Y, e.Bounds.Width - 16, e.Bounds.Height)
-            Dim fmt As StringFormat = New StringFormat()
+            Using fmt As StringFormat = New StringFormat()
             fmt.FormatFlags = StringFormatFlags.NoWrap
             fmt.Trimming = StringTrimming.EllipsisCharacter
             Dim style As StringFormatInfo = New StringFormatInfo(fmt)
@@ -94,6 +94,7 @@ Public Class frmSelectUser
                 End If
                 e.Handled = True
             End If
+            End Using
         Catch ex As Exception
             WriteLogError(LogLocation.Client, ex)
         End Try
@@ -212,7 +213,9 @@ Public Class frmSelectUser
     Public Sub SelectAll()
         Try
             For nLoop As Int16 = 0 To gvUser.RowCount - 1
-                gvUser.SetRowCellValue(nLoop, "FLG", True)
+                If Me.IsTriggeredByUser OrElse gvUser.GetRowCellValue(nLoop, "ATTACHMENTID").ToString <> "WR0005" Then
+                    gvUser.SetRowCellValue(nLoop, "FLG", True)
+                End If
             Next
             gvUser.Invalidate()
         Catch ex As Exception
