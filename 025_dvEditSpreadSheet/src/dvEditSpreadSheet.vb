@@ -228,6 +228,7 @@ Partial Public Class dvEditSpreadSheet
             DocMode = DocumentMode.EditDocument
             EnableDisableButton()
             xlsViewer.BeginUpdate()
+            Try
             ' The extension is compared in upper case, so ".xlsx" and ".XLSX" match alike. Any
             ' other extension loads nothing and leaves DocumentFormat at its previous value.
             Select Case IO.Path.GetExtension(FileName).ToUpper(Cl_En)
@@ -245,7 +246,9 @@ Partial Public Class dvEditSpreadSheet
                     DocumentFormat = DocumentFormat.Csv
             End Select
 
-            xlsViewer.EndUpdate()
+            Finally
+                xlsViewer.EndUpdate()
+            End Try
             ' Autosave starts only after a load that did not throw.
             EnableAutoSave = True
         Catch ex As Exception
