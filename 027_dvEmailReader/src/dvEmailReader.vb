@@ -200,7 +200,7 @@ Public Class dvEmailReader
 
                     Me.txtFrom.Text = msg.GetEmailSender(False, False)
                     Me.txtTo.Text = msg.GetEmailRecipients(MsgReader.Outlook.RecipientType.[To], False, False)
-                    Me.txtSent.Text = msg.SentOn.Value.LocalDateTime
+                    Me.txtSent.Text = If(msg.SentOn.HasValue, CStr(msg.SentOn.Value.LocalDateTime), "")
                     Me.txtCc.Text = msg.GetEmailRecipients(MsgReader.Outlook.RecipientType.Cc, False, False)
                     Me.txtSubject.Text = msg.Subject
                     Dim strBodyHtml As String = msg.BodyHtml
@@ -351,13 +351,20 @@ Public Class dvEmailReader
 
     Private Function GetTemporaryFolder() As String
         Dim path As String = IO.Path.Combine(System.IO.Path.GetTempPath(), "Melranex\ViewerAttachment")
-        If Directory.Exists(path) Then
-            DeleteFolder(path)
+        If _AttachmentFolder IsNot Nothing AndAlso Directory.Exists(_AttachmentFolder) Then
+            Try
+                DeleteFolder(_AttachmentFolder)
+            Catch ex As Exception
+                WriteLogError(LogLocation.Client, ex)
+            End Try
         End If
         path = IO.Path.Combine(path, Guid.NewGuid().ToString())
         IO.Directory.CreateDirectory(path)
+        _AttachmentFolder = path
         Return path
     End Function
+
+    Private _AttachmentFolder As String
 
     Private Sub AddDocs(ByVal Filename As String)
         Try
@@ -465,7 +472,7 @@ Public Class dvEmailReader
 
             rtfEmailViewer.Document.Selection = SearchCurr.CurrentResult
             rtfEmailViewer.EndUpdate()
-            SearchRTFRange = rtfEmailViewer.Document.CreateRange(SearchCurr.CurrentResult.[End], rtfEmailViewer.Document.Range.Length)
+            SearchRTFRange = rtfEmailViewer.Document.CreateRange(SearchCurr.CurrentResult.[End], rtfEmailViewer.Document.Range.End.ToInt() - SearchCurr.CurrentResult.[End].ToInt())
             LastRTFString = strText
 
         Catch ex As Exception
@@ -537,7 +544,7 @@ Public Class dvEmailReader
             Else
                 Header = "<table width='100%' ><tr><td style=""font-family: verdana; padding-left:16px; padding-right:16px; color: #a7adba; font-size: 85%; "" width=70>" & My.Resources.Subject & "</td><td style=""font-family: Verdana;font-size: 85%; "">{0}</td></tr><tr><td style=""font-family: verdana; padding-left:16px; padding-right:16px; color: #a7adba; font-size: 85%; "">" & My.Resources.fromEmail & "</td><td style=""font-family: Verdana;font-size: 85%; "">{1}</td></tr><tr><td style=""font-family: verdana; padding-left:16px; padding-right:16px;color: #a7adba; font-size: 85%; "">" & My.Resources.SentOn & "</td><td style=""font-family: Verdana;font-size: 85%; "">{2}</td></tr><tr><td style=""font-family: verdana; padding-left:16px; padding-right:16px; color: #a7adba; font-size: 85%; "">" & My.Resources.ToEmail & "</td><td style=""font-family: Verdana;font-size: 85%; "">{3}</td></tr><tr><td style=""font-family: verdana; padding-left:16px; padding-right:16px; color: #a7adba; font-size: 85%; "">" & My.Resources.CCEmail & "</td><td style=""font-family: Verdana;font-size: 85%; "">{4}</td></tr></table><p style=""color: #a7adba; text-decoration: underline;"" width=100%>&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;&nbsp;</p><br>"
             End If
-            Header = String.Format(Header, Me.txtSubject.Text, Me.txtFrom.Text, Me.txtSent.Text, Me.txtTo.Text, Me.txtCc.Text, Attachments)
+            Header = String.Format(Header, System.Net.WebUtility.HtmlEncode(Me.txtSubject.Text), System.Net.WebUtility.HtmlEncode(Me.txtFrom.Text), Me.txtSent.Text, System.Net.WebUtility.HtmlEncode(Me.txtTo.Text), System.Net.WebUtility.HtmlEncode(Me.txtCc.Text), Attachments)
             subDocument.InsertHtmlText(caretPosition, Header)
             Return serverRun
         Catch ex As Exception
@@ -552,12 +559,13 @@ Public Class dvEmailReader
                 XtraMessageBox.Show(My.Resources.A49, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
-            Dim PrinterServer As RichEditDocumentServer = GetDocumentServer()
-            Using printingSystem1 As New PrintingSystem()
-                Using link1 As New PrintableComponentLink(printingSystem1)
-                    link1.Component = PrinterServer
-                    link1.CreateDocument()
-                    link1.ShowPreviewDialog()
+            Using PrinterServer As RichEditDocumentServer = GetDocumentServer()
+                Using printingSystem1 As New PrintingSystem()
+                    Using link1 As New PrintableComponentLink(printingSystem1)
+                        link1.Component = PrinterServer
+                        link1.CreateDocument()
+                        link1.ShowPreviewDialog()
+                    End Using
                 End Using
             End Using
         Catch ex As Exception
@@ -571,7 +579,7 @@ Public Class dvEmailReader
                 XtraMessageBox.Show(My.Resources.A49, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
-            Dim PrinterServer As RichEditDocumentServer = GetDocumentServer()
+            Using PrinterServer As RichEditDocumentServer = GetDocumentServer()
             Dim s As String
             Dim dlgSave As New SaveFileDialog
             dlgSave.DefaultExt = "pdf"
@@ -599,6 +607,7 @@ Public Class dvEmailReader
                 XtraMessageBox.Show(My.Resources.EX1, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
             dlgSave.Dispose()
+            End Using
 
         Catch ex As Exception
             WriteLogError(LogLocation.Client, ex)
@@ -649,7 +658,7 @@ Public Class dvEmailReader
                 XtraMessageBox.Show(My.Resources.A49, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
-            Dim PrinterServer As RichEditDocumentServer = GetDocumentServer()
+            Using PrinterServer As RichEditDocumentServer = GetDocumentServer()
             Dim s As String
             Dim dlgSave As New SaveFileDialog
             dlgSave.DefaultExt = "pdf"
@@ -677,6 +686,7 @@ Public Class dvEmailReader
                 XtraMessageBox.Show(My.Resources.EX1, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
             dlgSave.Dispose()
+            End Using
 
         Catch ex As Exception
             WriteLogError(LogLocation.Client, ex)
@@ -690,7 +700,7 @@ Public Class dvEmailReader
             Dim strTemp As String = System.IO.Path.GetTempPath & "Melranex"
             Dim strPath As String = Path.GetFileNameWithoutExtension(FileName) & ".pdf"
             Dim strFullPath As String = Path.Combine(strTemp, strPath)
-            Dim PrinterServer As RichEditDocumentServer = GetDocumentServer()
+            Using PrinterServer As RichEditDocumentServer = GetDocumentServer()
 
             Dim fs As New System.IO.FileStream(strFullPath, FileMode.Create, FileAccess.Write)
             Dim TempStrm As New System.IO.MemoryStream
@@ -701,6 +711,7 @@ Public Class dvEmailReader
             DVImport.MainModule.Main(New String(0) {})
             Dim deleg As New DVImport.clsIPC
             deleg.MessageParse("SENDTODVSB?" + strFullPath)
+            End Using
 
         Catch ex As Exception
             WriteLogError(LogLocation.Client, ex)
