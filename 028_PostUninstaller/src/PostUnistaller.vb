@@ -85,16 +85,18 @@ Public Class PostUnistaller
                     ' If this service is missing or not running, Stop throws, the browser service
                     ' is skipped too, and setup still runs. WaitForStatus has no timeout, so a
                     ' service that never stops blocks here.
-                    Dim objService1 As ServiceController = New ServiceController("MSSQL" & "$" & "MELRANEX")
-                    objService1.Refresh()
-                    objService1.Stop()
-                    objService1.WaitForStatus(ServiceControllerStatus.Stopped)
+                    Using objService1 As ServiceController = New ServiceController("MSSQL" & "$" & "MELRANEX")
+                        objService1.Refresh()
+                        objService1.Stop()
+                        objService1.WaitForStatus(ServiceControllerStatus.Stopped)
+                    End Using
 
 
-                    Dim objService2 As ServiceController = New ServiceController("SQLBrowser")
-                    objService2.Refresh()
-                    objService2.Stop()
-                    objService2.WaitForStatus(ServiceControllerStatus.Stopped)
+                    Using objService2 As ServiceController = New ServiceController("SQLBrowser")
+                        objService2.Refresh()
+                        objService2.Stop()
+                        objService2.WaitForStatus(ServiceControllerStatus.Stopped)
+                    End Using
                 Catch ex As Exception
                 End Try
                 ' Waits until setup exits; SETUP.EXE must sit beside this program.
