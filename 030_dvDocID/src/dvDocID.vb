@@ -686,7 +686,7 @@ Public Class dvDocID
                         Dim f As New frmcustomtext(True, True, False)
                         f.txtstaic.Text = strindexdvalue
                         If f.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                            drfoundtocken(0)("PARAMETERS") = f.txtstaic.Text
+                            drfoundtocken(0)("PARAMETERS") = f.txtstaic.Text.Replace("♠", "")
                         End If
 
 
@@ -817,7 +817,7 @@ Public Class dvDocID
                     Dim f As New frmcustomtext(True, True, False)
                     f.txtstaic.Text = strindexdvalue
                     If f.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                        drfoundtocken(0)("PARAMETERS") = f.txtstaic.Text
+                        drfoundtocken(0)("PARAMETERS") = f.txtstaic.Text.Replace("♠", "")
                     End If
 
 
@@ -907,6 +907,7 @@ Public Class dvDocID
                     ' prompting again.
                     blnisglobalcounterdefined = True
                     TokenAddedtobox(token, "GNM", parameters)
+                    If ObjDB Is Nothing Then ObjDB = New clsSQLDBOperation(ConString)
                     Dim cproc As New ArrayList
                     Dim cprocv As New ArrayList
                     cproc.Add("STARTFROM")
