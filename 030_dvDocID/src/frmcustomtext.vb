@@ -78,8 +78,11 @@ Public Class frmcustomtext
 
         ' Rejects any edit that Integer.TryParse refuses, so letters or numbers past Integer range
         ' never reach the box; a value that parses is also left in counterval.
-        If Not Integer.TryParse(e.NewValue.ToString(), counterval) Then
+        Dim parsedval As Integer
+        If Not Integer.TryParse(e.NewValue.ToString(), parsedval) Then
             e.Cancel = True
+        Else
+            counterval = parsedval
         End If
     End Sub
 
