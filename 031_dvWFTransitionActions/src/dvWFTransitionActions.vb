@@ -905,6 +905,7 @@ Public Class dvWFTransitionActions
                                 flgfirstRecord = False
                             Else
                                 If indexTable.Rows(inC)("DATATYPE").ToString.ToUpper(Cl_En) = "USERGROUP" Then
+                                    strUserGroupValue = ""
                                     If indexTable.Rows(inC).Item("PROPERTYVALUE").ToString.Trim.StartsWith("UR") Then
                                         strUserGroupValue = (objDB.cmdExecuteScalar("SELECT FULLNAME FROM USERMASTER WHERE USERID='" & indexTable.Rows(inC).Item("DTPROPERTYVALUE").ToString.Trim.Replace("'", "''") & "'", False))
                                     ElseIf indexTable.Rows(inC).Item("PROPERTYVALUE").ToString.StartsWith("GR") Then
@@ -1143,6 +1144,7 @@ Public Class dvWFTransitionActions
                     gvAction.SetRowCellValue(Convert.ToInt32(12), gvAction.Columns("TOVALUE1"), strRelID)
                     gvAction.SetRowCellValue(Convert.ToInt32(12), gvAction.Columns("TOVALUE"), strRelName)
                 End If
+                objOpenVault.Dispose()
 
             End If
         Catch ex As Exception
