@@ -32,7 +32,7 @@ Public Class frmPurgeAudit
             ' Only the date part is sent, and the test is strictly less than, so entries from the
             ' chosen day itself are kept.
             objDB.cmdExecuteNonQuery("DELETE FROM SIGNATURE_LOG" &
-                                                        " WHERE SIGN_TIME < '" & Format(dtpPurgeDate.DateTime, "MM-dd-yyyy") & "'", Nothing, Nothing, Nothing, Nothing)
+                                                        " WHERE SIGN_TIME < '" & dtpPurgeDate.DateTime.Date.ToString("s", Globalization.CultureInfo.InvariantCulture) & "'", Nothing, Nothing, Nothing, Nothing)
 
             XtraMessageBox.Show(String.Format(My.Resources.M3, dtpPurgeDate.DateTime), msgTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Me.Close()
