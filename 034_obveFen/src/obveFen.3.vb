@@ -296,9 +296,9 @@ Partial Public Class obveFen
         Try
 
             ' Names are compared in upper case, so "Job" and "JOB" clash. A clash is rejected only
-            ' when the entered name differs from jName, and that comparison is case-sensitive.
+            ' when the entered name differs from jName, and that comparison ignores case.
             ' This check runs before the empty-name check.
-            If CInt(objDB.cmdExecuteScalar("SELECT COUNT(*) FROM EMAILJOBCONFIGURATION WHERE UPPER(JOBNAME)='" & Replace(Trim(txtJobName.Text.Trim()).ToUpper, "'", "''") & "'", False)) > 0 And jName <> txtJobName.Text.Trim() Then
+            If CInt(objDB.cmdExecuteScalar("SELECT COUNT(*) FROM EMAILJOBCONFIGURATION WHERE UPPER(JOBNAME)='" & Replace(Trim(txtJobName.Text.Trim()).ToUpper, "'", "''") & "'", False)) > 0 And Not String.Equals(jName, txtJobName.Text.Trim(), StringComparison.OrdinalIgnoreCase) Then
                 RaiseEvent DisplayErrorMessage("AES14")
                 Exit Sub
             End If
@@ -363,8 +363,8 @@ Partial Public Class obveFen
 
 
     Private Sub btnAddFolder_Click(sender As Object, e As EventArgs) Handles btnAddFolder.Click
+        Dim ofrmVault As OpenVault.frmOpenvault = Nothing
         Try
-            Dim ofrmVault As OpenVault.frmOpenvault
 
             If MainModule._controlUseAt = MainModule.UseAt.Client Then
                 ofrmVault = New OpenVault.frmOpenvault(strUserID, "QSEARCH", "", False, "*.msg", "DV", False, OpenVault.frmOpenvault.OpenVaultCallFrom.Client)
@@ -439,6 +439,10 @@ Partial Public Class obveFen
                 GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ElseIf MainModule._controlUseAt = MainModule.UseAt.Server Then
                 GalbeRio.ModMain.WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
+            End If
+        Finally
+            If ofrmVault IsNot Nothing Then
+                ofrmVault.Dispose()
             End If
         End Try
     End Sub
