@@ -237,8 +237,10 @@ Partial Public Class obveFen
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
-            connWait.Close()
-            connWait.Dispose()
+            If connWait IsNot Nothing AndAlso Not connWait.IsDisposed Then
+                connWait.Close()
+                connWait.Dispose()
+            End If
             RaiseEvent DisplayErrorMessage("AES21") 'COULD NOT SAVE
         End Try
     End Sub
@@ -476,10 +478,10 @@ Partial Public Class obveFen
                 End If
             Else
                 ' The dynamic placeholder row is added only when no row's FILENAME matches
-                ' "<<FILENAME>>".
+                ' "<<FILENAME>>", ignoring case.
                 Dim IsfilePresent As Boolean = False
                 For i As Int32 = 0 To dtDoc.Rows.Count - 1
-                    If dtDoc.Rows(i).Item("FILENAME").ToString = "<<FILENAME>>" Then
+                    If String.Equals(dtDoc.Rows(i).Item("FILENAME").ToString, "<<FILENAME>>", StringComparison.OrdinalIgnoreCase) Then
                         IsfilePresent = True
                     End If
                 Next
