@@ -46,22 +46,24 @@ Partial Public Class obveFen
     End Function
 
     ''' <summary>
-    ''' Puts the checked-out marker on the file icon. Modes 1 and 4 use imgChkOut image 0, and modes
-    ''' 2 and 5 use image 1.
+    ''' Puts the checked-out marker on the file icon. Modes 1, 4, 7 and 10 use imgChkOut image 0, and
+    ''' modes 2, 5, 8 and 11 use image 1.
     ''' </summary>
     Private Function CustomizeImage(ByVal ExistingIcon As Image, ByVal flgMode As Short) As Image
         Dim OrgIcon1, NewIcon As Bitmap
-        If flgMode = 1 Or flgMode = 4 Then
+        If flgMode = 1 Or flgMode = 4 Or flgMode = 7 Or flgMode = 10 Then
             OrgIcon1 = New Bitmap(imgChkOut.Images(0))
-        ElseIf flgMode = 2 Or flgMode = 5 Then
+        ElseIf flgMode = 2 Or flgMode = 5 Or flgMode = 8 Or flgMode = 11 Then
             OrgIcon1 = New Bitmap(imgChkOut.Images(1))
         End If
 
         Try
 
             Dim GraphicsFromIcon = System.Drawing.Graphics.FromImage(OrgIcon1)
+            GraphicsFromIcon.Dispose()
 
-            Dim ico1 As Icon = Icon.FromHandle(OrgIcon1.GetHicon())
+            Dim hIcon As IntPtr = OrgIcon1.GetHicon()
+            Dim ico1 As Icon = Icon.FromHandle(hIcon)
 
             Dim colorIcon1 = Image.GetPixelFormatSize(PixelFormat.Format32bppArgb)
 
@@ -71,6 +73,9 @@ Partial Public Class obveFen
             Dim graphics As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(NewIcon)
             ' The marker is drawn unscaled in the top-left 16x16 area, over the file icon.
             graphics.DrawIconUnstretched(ico1, New Rectangle(0, 0, 16, 16))
+            graphics.Dispose()
+            ico1.Dispose()
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then DestroyIcon(hIcon)
             CustomizeImage = NewIcon
             ' The link overlay goes on after the checkout marker, so in modes 4 and 5 the link is
             ' drawn on top.
@@ -81,6 +86,10 @@ Partial Public Class obveFen
             Call WriteLog(ex.ToString)
             If show_error Then MsgBox(ex.ToString)
         End Try
+    End Function
+
+    <System.Runtime.InteropServices.DllImport("user32.dll")>
+    Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
     End Function
 
     ''' <summary>
@@ -94,11 +103,15 @@ Partial Public Class obveFen
 
         Try
             Dim ProjectName As String = Assembly.GetExecutingAssembly.GetName.Name.ToString
-            Dim ico1 As New Icon(Assembly.GetExecutingAssembly.GetManifestResourceStream(Me.GetType, Link))
+            Dim LinkStream As System.IO.Stream = Assembly.GetExecutingAssembly.GetManifestResourceStream(Me.GetType, Link)
+            Dim ico1 As New Icon(LinkStream)
+            LinkStream.Dispose()
             Dim colorIcon1 = Image.GetPixelFormatSize(PixelFormat.Format32bppArgb)
             Dim NewIcon As Bitmap = CType(ExistingIcon, Bitmap)
             Dim graphics As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(NewIcon)
             graphics.DrawIconUnstretched(ico1, New Rectangle(0, 0, 16, 16))
+            graphics.Dispose()
+            ico1.Dispose()
             GetLinkImage = NewIcon
         Catch ex As Exception
             If show_error Then MsgBox(ex.ToString)
@@ -115,7 +128,7 @@ Partial Public Class obveFen
 
                 ' The rectangle is drawn one pixel outside the field bounds. The event is not
                 ' marked handled, so the normal field drawing still happens.
-                e.Graphics.DrawRectangle(New Pen(Color.Blue), New Rectangle(e.Bounds.X - 1, e.Bounds.Y - 1, e.Bounds.Width + 2, e.Bounds.Height + 2))
+                e.Graphics.DrawRectangle(Pens.Blue, New Rectangle(e.Bounds.X - 1, e.Bounds.Y - 1, e.Bounds.Width + 2, e.Bounds.Height + 2))
             End If
         Catch ex As Exception
             ' Errors are logged to the client or server location according to _controlUseAt. Any
@@ -132,7 +145,7 @@ Partial Public Class obveFen
 
 #Region "textbox Drag And Drop Event"
 
-    Private Sub txtFromName_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub txtFromName_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles txtFromName.DragEnter
         Try
             e.Effect = DragDropEffects.Move
         Catch ex As Exception
@@ -145,10 +158,10 @@ Partial Public Class obveFen
     End Sub
 
     ''' <summary>
-    ''' This handler also handles txtFromName.DragEnter, so the placeholder is written as soon as a
-    ''' drag enters the box. The text always replaces what was there.
+    ''' The placeholder is written when the drag is dropped on the box. The text always replaces
+    ''' what was there.
     ''' </summary>
-    Private Sub txtFromName_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles txtFromName.DragDrop, txtFromName.DragEnter
+    Private Sub txtFromName_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles txtFromName.DragDrop
         Try
             ' The dragged data is ignored and the property comes from the list box's current
             ' selection. With no selection, Items(-1) throws and is only logged.
