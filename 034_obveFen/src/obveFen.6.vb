@@ -357,6 +357,7 @@ Partial Public Class obveFen
         Dim strFilename As String
         Dim blnShowMessageForTaskDocument As Boolean = False
         Try
+            If objOpenVault IsNot Nothing Then objOpenVault.Dispose()
             objOpenVault = New frmOpenvault(strUserID, "TASK", "", False, "*.msg", "DV", False, OpenVault.frmOpenvault.OpenVaultCallFrom.AES)
             objOpenVault.blnfile = True
             objOpenVault.Text = strDVTitleClient
