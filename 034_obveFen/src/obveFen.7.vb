@@ -66,9 +66,11 @@ Partial Public Class obveFen
             If rows.Count > 0 Then
                 For Each row1 In rows
                     ' If several rows match, the last DATATYPE wins. If none match, strdatatype
-                    ' keeps the type from the previous selection.
+                    ' is cleared so no branch below refills the picker.
                     strdatatype = row1("DATATYPE")
                 Next
+            Else
+                strdatatype = String.Empty
             End If
             ' TEXT, STATIC and NUMERIC properties all take this branch and list the values stored
             ' in PROPERTYVALUE.
@@ -130,6 +132,7 @@ Partial Public Class obveFen
                 txtAddValue.Properties.SortColumnIndex = 3
                 ' With a Standard text edit style the user can type text that matches no row.
                 ' ProcessNewValue hands such text to txtAddValue_ProcessNewValue.
+                RemoveHandler txtAddValue.ProcessNewValue, AddressOf txtAddValue_ProcessNewValue
                 AddHandler txtAddValue.ProcessNewValue, AddressOf txtAddValue_ProcessNewValue
             ElseIf strdatatype.ToUpper(Cl_En) = "EXTERNAL" Then
                 txtAddValue.properties.datasource = Nothing
@@ -177,6 +180,7 @@ Partial Public Class obveFen
                 txtAddValue.Properties.ShowFooter = False
                 txtAddValue.Properties.ShowHeader = False
                 txtAddValue.Properties.SortColumnIndex = 3
+                RemoveHandler txtAddValue.ProcessNewValue, AddressOf txtAddValue_ProcessNewValue
                 AddHandler txtAddValue.ProcessNewValue, AddressOf txtAddValue_ProcessNewValue
             ElseIf strdatatype.ToUpper(Cl_En) = "NUMERIC" Then
                 Dim dt As New DataTable(lkpAddIndexes.EditValue)
@@ -229,6 +233,7 @@ Partial Public Class obveFen
                     .Properties.ShowHeader = False
                     .Properties.SortColumnIndex = 3
                 End With
+                RemoveHandler txtAddValue.ProcessNewValue, AddressOf txtAddValue_ProcessNewValue
                 AddHandler txtAddValue.ProcessNewValue, AddressOf txtAddValue_ProcessNewValue
             End If
             ' This runs whatever the data type, including types that match no branch and so leave
