@@ -240,11 +240,11 @@ Partial Public Class obveFen
                         Exit Sub
                     End If
 
-                    ' Over-long entries are cut to their first 254 characters. For example, 300
-                    ' characters become 254, while an entry of exactly 255 characters passes
+                    ' Over-long entries are cut to their first 255 characters. For example, 300
+                    ' characters become 255, while an entry of exactly 255 characters passes
                     ' unchanged.
                     If e.DisplayValue.ToString.Length > 255 Then
-                        e.DisplayValue = e.DisplayValue.ToString.Substring(0, 254)
+                        e.DisplayValue = e.DisplayValue.ToString.Substring(0, 255)
                     End If
 
                     Dim dt As DataTable = txtAddValue.Properties.DataSource
@@ -275,7 +275,7 @@ Partial Public Class obveFen
                     End If
 
                     If e.DisplayValue.ToString.Length > 255 Then
-                        e.DisplayValue = e.DisplayValue.ToString.Substring(0, 254)
+                        e.DisplayValue = e.DisplayValue.ToString.Substring(0, 255)
                     End If
 
                     Dim dt As DataTable = txtAddValue.Properties.DataSource
@@ -321,7 +321,7 @@ Partial Public Class obveFen
                     End If
 
                     If e.DisplayValue.ToString.Length > 255 Then
-                        e.DisplayValue = e.DisplayValue.ToString.Substring(0, 254)
+                        e.DisplayValue = e.DisplayValue.ToString.Substring(0, 255)
                     End If
 
                     Dim dt As DataTable = txtExtraAddValue.Properties.DataSource
@@ -347,7 +347,7 @@ Partial Public Class obveFen
                     End If
 
                     If e.DisplayValue.ToString.Length > 255 Then
-                        e.DisplayValue = e.DisplayValue.ToString.Substring(0, 254)
+                        e.DisplayValue = e.DisplayValue.ToString.Substring(0, 255)
                     End If
 
                     Dim dt As DataTable = txtExtraAddValue.Properties.DataSource
@@ -441,13 +441,14 @@ Partial Public Class obveFen
     ''' result back to both the editor and emailjobconfig. Cancel changes neither.
     ''' </summary>
     Private Sub HlEmailBody_OpenLink(sender As Object, e As OpenLinkEventArgs) Handles hlEmailBody.OpenLink
-        Dim Frm As New frmEmailBodyTemplate
+        Using Frm As New frmEmailBodyTemplate
         Frm.EmailBody = Me.emailjobconfig.EmailBody
         Frm.profileid = cmbRuleProfile.EditValue
         If Frm.ShowDialog = DialogResult.OK Then
             rcMessage.HtmlText = Frm.EmailBody
             Me.emailjobconfig.EmailBody = Frm.EmailBody
         End If
+        End Using
     End Sub
 
 
