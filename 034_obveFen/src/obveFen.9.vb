@@ -82,6 +82,7 @@ Partial Public Class obveFen
                 txtExtraAddValue.Properties.ShowHeader = False
                 txtExtraAddValue.Properties.SortColumnIndex = 3
 
+                RemoveHandler txtExtraAddValue.ProcessNewValue, AddressOf txtExtraAddValue_ProcessNewValue
                 AddHandler txtExtraAddValue.ProcessNewValue, AddressOf txtExtraAddValue_ProcessNewValue
 
             ElseIf strdatatype.ToUpper(Cl_En) = "EXTERNAL" Then
@@ -129,6 +130,7 @@ Partial Public Class obveFen
                 txtExtraAddValue.Properties.ShowHeader = False
                 txtExtraAddValue.Properties.SortColumnIndex = 3
 
+                RemoveHandler txtExtraAddValue.ProcessNewValue, AddressOf txtExtraAddValue_ProcessNewValue
                 AddHandler txtExtraAddValue.ProcessNewValue, AddressOf txtExtraAddValue_ProcessNewValue
 
             ElseIf strdatatype.ToUpper(Cl_En) = "NUMERIC" Then
@@ -174,6 +176,7 @@ Partial Public Class obveFen
                 txtExtraAddValue.Properties.ShowFooter = False
                 txtExtraAddValue.Properties.ShowHeader = False
                 txtExtraAddValue.Properties.SortColumnIndex = 3
+                RemoveHandler txtExtraAddValue.ProcessNewValue, AddressOf txtExtraAddValue_ProcessNewValue
                 AddHandler txtExtraAddValue.ProcessNewValue, AddressOf txtExtraAddValue_ProcessNewValue
             End If
             ' The tooltip repeats the chosen index text, which may be cut off in a narrow box.
