@@ -54,7 +54,7 @@ Public Class ADConfigUserControl
         arrParam = New ArrayList()
         arrValue = New ArrayList()
         Try
-            ' blnFirstAD is True only while Load_ADSettings sets the check box from stored data,
+            ' blnFirstAD is True only while the code sets the check box itself,
             ' so that programmatic change neither prompts the user nor writes to the database.
             If blnFirstAD = False Then
                 If chkEnableAD.CheckState = CheckState.Checked Then
@@ -65,11 +65,13 @@ Public Class ADConfigUserControl
                         If frmADSetting.ShowDialog() = DialogResult.OK Then
                             FillADSetting()
                             updateADSettingNull(True)
-                            cmdEditADSetting.Enabled = True
+                            ADSettingGroupEnable(True)
                         Else
                             ' When the dialog is cancelled, the check box goes back to unchecked
                             ' and the disabled state is saved.
+                            blnFirstAD = True
                             chkEnableAD.CheckState = CheckState.Unchecked
+                            blnFirstAD = False
                             updateADSettingNull(False)
                         End If
                         frmADSetting.Dispose()
@@ -98,6 +100,7 @@ Public Class ADConfigUserControl
     End Sub
     Private Sub FillADSetting()
         Try
+            CloseConnection()
             objDB = New DBOperation.clsSQLDBOperation(ConnectionString)
             objDB.OpenConnection()
             arrParam = New ArrayList()
@@ -129,7 +132,9 @@ Public Class ADConfigUserControl
                 ADPort = dt.Rows.Item(i).Item("ADPORT").ToString
                 ADUser = dt.Rows.Item(i).Item("ADUSER").ToString
                 ADPassword = dt.Rows.Item(i).Item("ADPASSWORD").ToString
+                blnFirstAD = True
                 chkEnableAD.Checked = CBool(dt.Rows.Item(i).Item("ADENABLED").ToString)
+                blnFirstAD = False
             Next
             objDB.closeConnection()
         Catch ex As Exception
