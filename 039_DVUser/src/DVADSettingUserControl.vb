@@ -154,12 +154,12 @@ Public Class DVADSettingUserControl
         ' Tries to bind to the directory with the entered values and returns True only if the bind
         ' succeeds. The caller must first make sure the domain is not blank.
         Dim frm As DevExpress.Utils.WaitDialogForm = Nothing
+        Dim dc As System.DirectoryServices.DirectoryEntry = Nothing
+        Dim dirSearcher As System.DirectoryServices.DirectorySearcher = Nothing
         Try
             frm = New DevExpress.Utils.WaitDialogForm("", My.Resources.App_Processing, New Size(120, 50), ParentForm)
-            Dim dc As System.DirectoryServices.DirectoryEntry
             Dim dcStrings() As String
             Dim extendDC As String
-            Dim dirSearcher As System.DirectoryServices.DirectorySearcher
             dc = New System.DirectoryServices.DirectoryEntry()
             dcStrings = txtDomain.Text.Trim().Split("."c)
             extendDC = "/"
@@ -167,7 +167,7 @@ Public Class DVADSettingUserControl
                 extendDC = extendDC & "dc=" & dcStrings(i) & ","
             Next
             extendDC = extendDC.Substring(0, extendDC.Length - 1)
-            dc.Path = "LDAP:" & "//" & txtServerName.Text.Trim() & extendDC
+            dc.Path = "LDAP:" & "//" & txtServerName.Text.Trim() & ":" & txtPort.Text.Trim() & extendDC
             dc.Username = txtUser.Text.Trim()
             dc.Password = txtPwd.Text.Trim()
             dc.AuthenticationType = System.DirectoryServices.AuthenticationTypes.Secure
@@ -201,6 +201,9 @@ Public Class DVADSettingUserControl
             frm.Close()
             frm.Dispose()
             Return False
+        Finally
+            If dirSearcher IsNot Nothing Then dirSearcher.Dispose()
+            If dc IsNot Nothing Then dc.Dispose()
         End Try
     End Function
     Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
