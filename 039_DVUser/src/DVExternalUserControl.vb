@@ -290,7 +290,7 @@ Public Class DVExternalUserControl
                 WriteLogError(ModMain.LogLocation.Server, Ex)
             End If
             ' Rolls back only a transaction this call opened and that is still open.
-            If blnTranStarted And objDB.blnTran Then
+            If blnTranStarted AndAlso objDB.blnTran Then
                 objDB.RollbackTran()
             End If
             If show_error Then
