@@ -20,8 +20,8 @@ Partial Public Class FrmActivedirectoySetting
 
             'This setup for Client DVUser
             newImage = New Icon(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(GetType(DVUserModule), "AppIconClient.ico"))
-            ' If the key is missing, OpenSubKey returns Nothing and the constructor throws.
-            strSkinName = CType(Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB\", False).GetValue("SKIN"), String)
+            ' If the key is missing, Registry.GetValue returns Nothing.
+            strSkinName = CType(Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\MELRANEX\DVSB\", "SKIN", Nothing), String)
             LookAndFeel.SkinName = ConvertSkinName(strSkinName)
 
 
@@ -97,6 +97,7 @@ Partial Public Class FrmActivedirectoySetting
 
             ' This replaces the objDB created in Load, so Load's closeConnection afterwards acts
             ' on this instance.
+            CloseConnection()
             objDB = New DBOperation.clsSQLDBOperation(ConnectionString)
             objDB.OpenConnection()
             arrParam = New ArrayList
@@ -160,7 +161,7 @@ Partial Public Class FrmActivedirectoySetting
                 strDomain += "dc=" & arrDomain(i) & ","
             Next
             strDomain = strDomain.Substring(0, strDomain.Length - 1)
-            root.Path = "LDAP://" & txtServerName.Text.Trim & strDomain
+            root.Path = "LDAP://" & txtServerName.Text.Trim & ":" & txtPort.Text.Trim & strDomain
 
             ' Bind to the native AdsObject to force authentication.
             root.Username = txtUser.Text.Trim
@@ -184,6 +185,9 @@ Partial Public Class FrmActivedirectoySetting
                     WriteLogError(LogLocation.Server, ex)
                 End If
                 Return False
+            Finally
+                search.Dispose()
+                root.Dispose()
             End Try
 
             waitform.Close()
@@ -305,12 +309,16 @@ Partial Public Class FrmActivedirectoySetting
             End If
 
 
-            objDB.closeConnection()
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
                 WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(LogLocation.Server, ex)
+            End If
+            XtraMessageBox.Show(ex.Message, strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If objDB IsNot Nothing Then
+                objDB.closeConnection()
             End If
         End Try
 
