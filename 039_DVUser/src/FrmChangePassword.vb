@@ -20,11 +20,15 @@ Public Class FrmChangePassword
         sUID = strUID
         If _controlUseAt = UseAt.Client Then
             newImage = New System.Drawing.Icon(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(GetType(DVUserModule), "AppIconClient.ico"))
-            strSkinName = CType(Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False).GetValue("SKIN"), String)
+            Using key As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False)
+                If key IsNot Nothing Then strSkinName = CType(key.GetValue("SKIN"), String)
+            End Using
             Me.LookAndFeel.SkinName = ConvertSkinName(strSkinName)
         ElseIf _controlUseAt = UseAt.Server Then
             newImage = New System.Drawing.Icon(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(GetType(DVUserModule), "AppIcon.ico"))
-            strSkinName = CType(Registry.LocalMachine.OpenSubKey("SOFTWARE\MELRANEX\DVSB\SERVER\", False).GetValue("SKIN"), String)
+            Using key As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\MELRANEX\DVSB\SERVER\", False)
+                If key IsNot Nothing Then strSkinName = CType(key.GetValue("SKIN"), String)
+            End Using
             Me.LookAndFeel.SkinName = ConvertSkinName(strSkinName)
         End If
     End Sub
@@ -56,6 +60,8 @@ Public Class FrmChangePassword
             Else
                 objDB.cmdExecuteNonQuery("UPDATE USERMASTER SET PASSWARD='" & Replace(strPwd, Chr(39), "''") & "'WHERE USERID='" & Replace(sUID, Chr(39), "''") & "'", Nothing, Nothing, Nothing, Nothing)
             End If
+            StrUrPWD = Trim(txtNew.Text)
+            Me.DialogResult = Windows.Forms.DialogResult.OK
 
             XtraMessageBox.Show(Message("GU14"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
 
@@ -76,7 +82,7 @@ Public Class FrmChangePassword
 
                 strMessage = "<table width=100% cellspacing=0 border=0 align=Left style=""font-family: verdana; font-size: 90%;color: black"">"
                 strMessage = strMessage & "<tr><td align=left>"
-                strMessage = strMessage & String.Format(My.Resources.frmChngPswd_Email_body, strUname, Trim(txtNew.Text))
+                strMessage = strMessage & String.Format(My.Resources.frmChngPswd_Email_body, System.Net.WebUtility.HtmlEncode(strUname), System.Net.WebUtility.HtmlEncode(Trim(txtNew.Text)))
 
                 If sUID.StartsWith("EU") Then
                     strsql = ""
@@ -109,6 +115,7 @@ Public Class FrmChangePassword
             StrUrPWD = Trim(txtNew.Text)
             Me.Close()
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message, strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Error)
             If _controlUseAt = UseAt.Client Then
                 WriteLogError(LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
