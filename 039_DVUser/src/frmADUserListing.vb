@@ -164,7 +164,8 @@ Public Class frmADUserListing
 
                         Dim uid As Integer
                         uid = 0
-                        For Each srResults As SearchResult In LDAPAddress.FindAll()
+                        Using results As SearchResultCollection = LDAPAddress.FindAll()
+                        For Each srResults As SearchResult In results
                             uid = uid + 1
                             Dim newR As DataRow = dtuser.NewRow
                             Dim searchInLoad As DataRow = dsUserListing.Tables("USERS").Rows.Find(srResults.GetDirectoryEntry.Properties("SAMAccountName").Value)
@@ -191,6 +192,7 @@ Public Class frmADUserListing
                             newR("GID") = ""
                             dtuser.Rows.Add(newR)
                         Next
+                        End Using
                     ElseIf fetchUsingPrincipalContext = True Then
                         Dim uid As Integer
                         uid = 0
@@ -221,6 +223,7 @@ Public Class frmADUserListing
                     gdUsers.DataSource = dtuser
                     lblADUserCount.Text = String.Format(My.Resources.FirstUsers, dtuser.Rows.Count.ToString)
                 Else
+                    DefaultCursorSB()
                     Exit Function
                 End If
             End If
@@ -234,6 +237,8 @@ Public Class frmADUserListing
                 Case UseAt.Server
                     WriteLogError(LogLocation.Server, ex)
             End Select
+        Finally
+            LDAPAddress.Dispose()
         End Try
 
     End Function
