@@ -109,11 +109,11 @@ Public Class frmOUListings
             ' Drops the trailing comma, so "corp.local" gives "/dc=corp,dc=local".
             domainRootPath = domainRootPath.Substring(0, domainRootPath.Length - 1)
             Using rootEntry As New DirectoryEntry("LDAP://" & ADServer & domainRootPath)
-                Dim searcher As New DirectorySearcher(rootEntry)
+                Using searcher As New DirectorySearcher(rootEntry)
                 searcher.Filter = "(&(objectClass=organizationalUnit))"
                 searcher.SearchScope = DirectoryServices.SearchScope.Subtree
                 searcher.PropertiesToLoad.Add("distinguishedName")
-                Dim results As SearchResultCollection = searcher.FindAll()
+                Using results As SearchResultCollection = searcher.FindAll()
                 dtUserListing = New DataTable
                 dtUserListing.Columns.Add("OUNAME")
                 dtUserListing.Columns.Add("DISTINGUISHEDNAME")
@@ -131,17 +131,20 @@ Public Class frmOUListings
 
                 For Each result As SearchResult In results
                     Dim row As DataRow = dtUserListing.NewRow
-                    row("OUNAME") = result.GetDirectoryEntry().Properties("name").Value
-                    Dim collectionPath As String = result.GetDirectoryEntry().Properties("distinguishedName").Value
+                    Dim collectionPath As String
+                    Using ouEntry As DirectoryEntry = result.GetDirectoryEntry()
+                        row("OUNAME") = ouEntry.Properties("name").Value
+                        collectionPath = ouEntry.Properties("distinguishedName").Value
+                    End Using
                     row("DISTINGUISHEDNAME") = collectionPath
                     Dim ouUnitPaths As String() = collectionPath.ToString.Split(",").ToArray
                     Array.Reverse(ouUnitPaths)
                     Dim ouFinalPath As String = ""
-                    ' Skips the first two reversed parts, the two domain components of a two-label
-                    ' domain. Example: "OU=Sales,OU=Staff,DC=corp,DC=local" reversed gives
+                    ' Skips the reversed domain components, one per label of the domain.
+                    ' Example: "OU=Sales,OU=Staff,DC=corp,DC=local" reversed gives
                     ' "DC=local","DC=corp","OU=Staff","OU=Sales", so the path becomes
                     ' "Staff/Sales".
-                    For i As Integer = 2 To ouUnitPaths.Length - 1
+                    For i As Integer = parts.Length To ouUnitPaths.Length - 1
                         ouFinalPath &= ouUnitPaths(i).ToString.Replace("OU=", "") & "/"
                     Next
 
@@ -150,9 +153,9 @@ Public Class frmOUListings
 
                     dtUserListing.Rows.Add(row)
                 Next
-                ' FindAll results hold unmanaged directory handles and are released explicitly.
-                results.Dispose()
-                searcher.Dispose()
+                ' FindAll results hold unmanaged directory handles and are released when their Using blocks end.
+                End Using
+                End Using
                 dtUserListing.AcceptChanges()
             End Using
 
