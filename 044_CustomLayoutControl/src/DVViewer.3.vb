@@ -40,6 +40,7 @@ Partial Public Class DVViewer
 
             If pGridInfo IsNot Nothing Then
 
+                Dim titleFont As New Font(e.Appearance.Font, FontStyle.Bold)
                 If parentView.IsRowSelected(e.RowHandle) Then
 
                     ' During a Ctrl/Shift click, a row is painted as selected only if it was in
@@ -54,27 +55,30 @@ Partial Public Class DVViewer
                             ' Title layout is a space, the display text, ten spaces, then the page
                             ' count from the detail view's row count, drawn 3 pixels below the
                             ' cell top.
-                            e.Graphics.DrawString(" " & e.DisplayText & "          " + String.Format(My.Resources.PageCount, pGridInfo.RowCount), New Font(e.Appearance.Font, FontStyle.Bold), Brushes.Black, New Rectangle(e.Bounds.X, e.Bounds.Y + 3, e.Bounds.Width, e.Bounds.Height))
+                            e.Graphics.DrawString(" " & e.DisplayText & "          " + String.Format(My.Resources.PageCount, pGridInfo.RowCount), titleFont, Brushes.Black, New Rectangle(e.Bounds.X, e.Bounds.Y + 3, e.Bounds.Width, e.Bounds.Height))
+                            brDocTitle.Dispose()
 
                         Else
                             Me.brDocTitle = New Drawing2D.LinearGradientBrush(e.Bounds, Me.titleColor_unselected, Me.titleColor2_unselected, Drawing2D.LinearGradientMode.Vertical)
                             e.Graphics.FillRectangle(Me.brDocTitle, e.Bounds)
-                            e.Graphics.DrawString(" " & e.DisplayText & "          " + String.Format(My.Resources.PageCount, pGridInfo.RowCount), New Font(e.Appearance.Font, FontStyle.Bold), Me.titleFont_Unselected, New Rectangle(e.Bounds.X, e.Bounds.Y + 3, e.Bounds.Width, e.Bounds.Height))
+                            e.Graphics.DrawString(" " & e.DisplayText & "          " + String.Format(My.Resources.PageCount, pGridInfo.RowCount), titleFont, Me.titleFont_Unselected, New Rectangle(e.Bounds.X, e.Bounds.Y + 3, e.Bounds.Width, e.Bounds.Height))
+                            brDocTitle.Dispose()
                         End If
 
                     Else
                         Me.brDocTitle = New Drawing2D.LinearGradientBrush(e.Bounds, System.Drawing.Color.Orange, System.Drawing.Color.NavajoWhite, Drawing2D.LinearGradientMode.Vertical)
                         e.Graphics.FillRectangle(Me.brDocTitle, e.Bounds)
-                        e.Graphics.DrawString(" " & e.DisplayText & "          " + String.Format(My.Resources.PageCount, pGridInfo.RowCount), New Font(e.Appearance.Font, FontStyle.Bold), Brushes.Black, New Rectangle(e.Bounds.X, e.Bounds.Y + 3, e.Bounds.Width, e.Bounds.Height))
+                        e.Graphics.DrawString(" " & e.DisplayText & "          " + String.Format(My.Resources.PageCount, pGridInfo.RowCount), titleFont, Brushes.Black, New Rectangle(e.Bounds.X, e.Bounds.Y + 3, e.Bounds.Width, e.Bounds.Height))
                         brDocTitle.Dispose()
                     End If
 
                 Else
                     Me.brDocTitle = New Drawing2D.LinearGradientBrush(e.Bounds, Me.titleColor_unselected, Me.titleColor2_unselected, Drawing2D.LinearGradientMode.Vertical)
                     e.Graphics.FillRectangle(Me.brDocTitle, e.Bounds)
-                    e.Graphics.DrawString(" " & e.DisplayText & "          " + String.Format(My.Resources.PageCount, pGridInfo.RowCount), New Font(e.Appearance.Font, FontStyle.Bold), Me.titleFont_Unselected, New Rectangle(e.Bounds.X, e.Bounds.Y + 3, e.Bounds.Width, e.Bounds.Height))
+                    e.Graphics.DrawString(" " & e.DisplayText & "          " + String.Format(My.Resources.PageCount, pGridInfo.RowCount), titleFont, Me.titleFont_Unselected, New Rectangle(e.Bounds.X, e.Bounds.Y + 3, e.Bounds.Width, e.Bounds.Height))
                     brDocTitle.Dispose()
                 End If
+                titleFont.Dispose()
 
                 ' Stops the grid's default painting over the custom title.
                 e.Handled = True
