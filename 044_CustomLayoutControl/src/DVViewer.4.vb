@@ -163,7 +163,7 @@ Partial Public Class DVViewer
                 GridView1.SetMasterRowExpandedEx(i, 0, True)
                 If MasterRowVisibility = False Then
                     Dim view As LayoutView = TryCast(GridView1.GetDetailView(i, 0), LayoutView)
-                    view.ZoomView()
+                    If view Is Nothing = False Then view.ZoomView()
                 End If
             Next i
         Catch ex As Exception
@@ -291,9 +291,9 @@ Partial Public Class DVViewer
             Dim view As LayoutView
             For i As Int32 = 0 To GridView1.RowCount - 1
                 view = TryCast(GridView1.GetDetailView(i, 0), LayoutView)
-                ' The first row without a detail view ends the method, which leaves later views
-                ' and the master scrollbar unchanged.
-                If view Is Nothing Then Exit Sub
+                ' A row without a detail view is skipped, so later views and the master
+                ' scrollbar are still updated.
+                If view Is Nothing Then Continue For
                 If val Then
                     view.OptionsBehavior.ScrollVisibility = ScrollVisibility.Auto
                 Else
