@@ -102,6 +102,7 @@ Module main_module
                 ' Registry paths are written only after the new set verifies, so after a failed
                 ' run later differential runs still point at the last verified full set.
                 If Not blnBkVerify Then
+                    SendEmailAlert4Backup(False)
                     Exit Sub
                 End If
 
@@ -126,6 +127,7 @@ Module main_module
                     If (databasebackupflag = "manual") Then
                         FullBackup()
                         If Not blnBkVerify Then
+                            SendEmailAlert4Backup(False)
                             Exit Sub
                         End If
 
@@ -162,7 +164,11 @@ Module main_module
                         exception_flag = False
                     End If
                     'Send Email Alert on Backup Successful Condition
-                    SendEmailAlert4Backup(True)
+                    Try
+                        SendEmailAlert4Backup(True)
+                    Catch exAlert As Exception
+                        WriteLogServer(exAlert.ToString)
+                    End Try
                 Catch ex As Exception
                     WriteLogServer(ex.ToString)
                     If GalbeRio.ModMain.show_error Then
@@ -172,8 +178,9 @@ Module main_module
                     ' while it reads "manual" the whole set folder goes, otherwise only this run's
                     ' differential folder.
                     If Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", False).GetValue("backupflag") = "manual" Then
-                        full_path = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("scheduleBackupLocation")
-                        Directory.Delete(full_path, True)
+                        If Directory.Exists(full_path) Then
+                            Directory.Delete(full_path, True)
+                        End If
                     Else
                         Directory.Delete(incremental_folderpath, True)
                     End If
@@ -340,7 +347,7 @@ Module main_module
                 objDB.closeConnection()
             Catch sqlex As Exception
             End Try
-            WriteLogServer("File is - " & st.ToString & ex.ToString)
+            WriteLogServer("File is - " & st & ex.ToString)
 
             If GalbeRio.ModMain.show_error Then
                 MessageBox.Show(ex.ToString)
@@ -587,8 +594,8 @@ Module main_module
                         rst.Devices.Remove(bdi)
                     Next
 
-                    ' Only a failed verification clears the flag. An exception thrown while
-                    ' verifying is logged below and leaves it True.
+                    ' A failed verification clears the flag, and so does an exception thrown
+                    ' while verifying, which is logged below.
                     If Not bkVerified Then
                         blnBkVerify = False
                         WriteLogServer("Full backup could not verify at path " & dvBkFile)
@@ -599,6 +606,7 @@ Module main_module
                     End If
 
                 Catch excB As Exception
+                    blnBkVerify = False
                     WriteLogServer("Error while verifying Full Backup. Error is " & excB.ToString)
                 End Try
 
