@@ -206,6 +206,7 @@ Public Class clsEntireNetwork
                     ' InStr gives 0 when there is no match. Any other position counts as True, so
                     ' "\\" may appear anywhere in the text.
                     If InStr(STRnodes, "\\", CompareMethod.Text) Then
+                        pNR.lpRemoteName = STRnodes
                         EnumerateServers(ResourceScope.RESOURCE_GLOBALNET, _
                                 ResourceType.RESOURCETYPE_DISK, _
                                 ResourceDisplayType.RESOURCEDISPLAYTYPE_SERVER, _
