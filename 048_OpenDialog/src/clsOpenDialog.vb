@@ -211,6 +211,11 @@ Public Class clsOpenDialog
             If GalbeRio.show_error = True Then
                 MessageBox.Show(exp.ToString)
             End If
+        Finally
+            If Me.frmImport IsNot Nothing Then
+                Me.frmImport.Dispose()
+                Me.frmImport = Nothing
+            End If
         End Try
 
 
