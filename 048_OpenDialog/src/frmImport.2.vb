@@ -360,7 +360,7 @@ Partial Public Class frmImport
     End Sub
 
     Private Sub savetodisk(ByVal imglst As ImageList)
-        For k As Integer = 0 To imglst.Images.Count - 2
+        For k As Integer = 0 To imglst.Images.Count - 1
             imglst.Images(k).Save("D:\CSV\" & k & ".png")
         Next
     End Sub
@@ -378,12 +378,12 @@ Partial Public Class frmImport
             imgMainCol_used = imgColMain_org
 
             ' Together with the loop below, this adds as many combo items and IconArrayMain
-            ' entries as the image collection has images, and every item uses the last image. With
-            ' 23 images, that gives 23 items, each showing image 22.
-            mainModule.iconCombo.Items.AddRange(New DevExpress.XtraEditors.Controls.ImageComboBoxItem() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem("", imgMainCol_used.Images.Count - 1, imgMainCol_used.Images.Count - 1)})
+            ' entries as the image collection has images, and each item uses its own index. With
+            ' 23 images, that gives 23 items, showing images 0 to 22.
+            mainModule.iconCombo.Items.AddRange(New DevExpress.XtraEditors.Controls.ImageComboBoxItem() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem("", 0, 0)})
             IconArrayMain.Add("")
             For i As Integer = 0 To imgMainCol_used.Images.Count - 2
-                mainModule.iconCombo.Items.AddRange(New DevExpress.XtraEditors.Controls.ImageComboBoxItem() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem("", imgMainCol_used.Images.Count - 1, imgMainCol_used.Images.Count - 1)})
+                mainModule.iconCombo.Items.AddRange(New DevExpress.XtraEditors.Controls.ImageComboBoxItem() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem("", i + 1, i + 1)})
                 IconArrayMain.Add("")
             Next
 
