@@ -309,6 +309,7 @@ Partial Public Class frmImport
             FileListView.Items.AddRange(itemcol.ToArray)
             FileListView.EndUpdate()
         Catch ex As Exception
+            FileListView.EndUpdate()
             WriteLog(ex.ToString)
             If show_error = True Then MessageBox.Show(ex.ToString)
         Finally
@@ -565,13 +566,12 @@ Partial Public Class frmImport
             ' That is always found in "*.*", so every file passes.
             If StrFilterExt.Substring(StrFilterExt.LastIndexOf(".") + 1).ToUpper(Cl_En) = "*" Then ext = "*"
 
-            ' Matching is a case-insensitive substring test against the whole comma list. For
-            ' example, "report.PDF" gives "PDF", which is found in "*.Pdf", so the file passes.
-            If InStr(StrFilterExt.ToUpper(Cl_En), ext.ToUpper(Cl_En)) > 0 Then
-                Return True
-            Else
-                Return False
-            End If
+            ' Matching is a case-insensitive comparison against each pattern in the comma list. For
+            ' example, "report.PDF" gives "PDF", which matches "*.Pdf", so the file passes.
+            For Each pattern As String In StrFilterExt.Split(","c)
+                If pattern.Trim().ToUpper(Cl_En) = ("*." & ext).ToUpper(Cl_En) Then Return True
+            Next
+            Return False
         Catch ex As Exception
             WriteLog(ex.ToString)
             If show_error = True Then MessageBox.Show(ex.ToString)
