@@ -183,7 +183,7 @@ Partial Public Class frmImport
                 If arrSelectedItems Is Nothing Then
                     arrSelectedItems = New ArrayList()
                 End If
-                arrSelectedItems.Add(FileListView.SelectedItems(0).Index)
+                arrSelectedItems.Add(FileListView.GetItemAt(e.X, e.Y).Index)
                 Exit Sub
             End If
             ' PrevItemNo = 0 also means "no previous item", so the first row is never cleared
@@ -426,9 +426,9 @@ Partial Public Class frmImport
                     If (trvDir.FocusedNode.Nodes(i).Nodes.Count > 0) Then
                         trvDir.DeleteNode(trvDir.FocusedNode.Nodes(i).Nodes.Item(0))
                     End If
-                    ' After the first non-"MC" node that has children, later siblings are not
-                    ' visited.
-                    Exit For
+                    ' A non-"MC" node that has children loses at most one child, then the next
+                    ' sibling is visited.
+                    Continue For
                 End If
                 If Not trvDir.FocusedNode.Nodes.Item(i).Tag = "MN" Then Continue For
 
