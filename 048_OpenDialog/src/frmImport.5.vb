@@ -22,7 +22,7 @@ Partial Public Class frmImport
                     ' A newly created folder is matched by name here, and its path is built by
                     ' prefixing strdrname. Once a flag is reset, later items in the loop take
                     ' their Tag unchanged.
-                    If blnNewFolderCreated And Not blnEditLable And strNewFolderName = FileListView.SelectedItems(0).Tag.ToString Then
+                    If blnNewFolderCreated And Not blnEditLable And strNewFolderName = FileListView.SelectedItems(i).Tag.ToString Then
                         blnNewFolderCreated = False
                         strSelected = strdrname & FileListView.SelectedItems(i).Tag.ToString
                     ElseIf blnEditLable Then
@@ -285,7 +285,7 @@ Partial Public Class frmImport
                     If FileSize = 0 Then FileSize = 1
                     itm.SubItems.Add(FileSize.ToString & " KB")
                     'get file extension
-                    If strflname.LastIndexOf(".") <> -1 Then
+                    If strflname.LastIndexOf(".") > strflname.LastIndexOf(IO.Path.DirectorySeparatorChar) Then
                         Strtype = GetExtensionInfo(strflname.Substring(strflname.LastIndexOf(".")))
                         itm.SubItems.Add(Strtype)
                     Else
@@ -365,7 +365,7 @@ Partial Public Class frmImport
                     If FileSize = 0 Then FileSize = 1
                     itm.SubItems.Add(FileSize.ToString & " KB")
                     'get file extension
-                    If InStr(strflname1, ".") > 0 Then
+                    If strflname1.LastIndexOf(".") > strflname1.LastIndexOf(IO.Path.DirectorySeparatorChar) Then
                         Strtype = GetExtensionInfo(strflname1.Substring(strflname1.LastIndexOf(".")))
                         itm.SubItems.Add(Strtype)
                     Else
@@ -444,10 +444,11 @@ Partial Public Class frmImport
                 ' bytes gives 1.5 GB.
                 lstH.SubItems.Add(Math.Round(CLng(CULng(dsk("FREESPACE")).ToString) / (1024 ^ 3), 2).ToString & "  GB")
 
+                dsk.Dispose()
                 itemcol.Add(lstH)
             Next
 
-            CreateColumnHeaders("FD")
+            CreateColumnHeaders("DR")
             FileListView.Items.AddRange(itemcol.ToArray)
             FileListView.EndUpdate()
 
