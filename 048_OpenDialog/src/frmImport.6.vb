@@ -366,7 +366,7 @@ exit1:      Try
     ''' <summary>
     ''' Returns True when the file can be opened for reading under a read lock. On failure it
     ''' returns False. If the file exists, it is also launched with its associated program, and
-    ''' Alt+F4 is sent to the active window.
+    ''' the main window of the launched process is then asked to close.
     ''' </summary>
     Private Function CheckOpen(path As String) As Boolean
         Try
@@ -376,8 +376,14 @@ exit1:      Try
             Return True
         Catch ex As Exception
             If File.Exists(path) Then
-                Process.Start(path)
-                SendKeys.SendWait("%{F4}")
+                Dim proc As Process = Process.Start(path)
+                If proc IsNot Nothing Then
+                    Try
+                        proc.WaitForInputIdle()
+                        proc.CloseMainWindow()
+                    Catch
+                    End Try
+                End If
                 Application.DoEvents()
             End If
         End Try
@@ -405,10 +411,8 @@ exit1:      Try
                 _iconIndex = IconArrayMain.IndexOf(ext)
             End If
             If _iconIndex = -1 Then
-                ' The thread is started only after the image has been added, so Count - 1 in
+                ' ADDICONE runs only after the image has been added, so Count - 1 in
                 ' ADDICONE points at the new icon.
-                Dim myThread As New Thread(New ThreadStart(AddressOf ADDICONE))
-                myThread.SetApartmentState(ApartmentState.MTA)
                 Select Case ext
                     Case "DT"
                         ' The same icon goes to both image lists so their indexes stay aligned.
@@ -436,7 +440,7 @@ exit1:      Try
                         ImageListIcons.Images.Add(GetSpecialIcon(SpecialIcon.Drives))
                         imgMainCol_used.Images.Add(GetSpecialIcon(SpecialIcon.Drives))
                 End Select
-                myThread.Start()
+                ADDICONE()
                 IconArrayMain.Add(ext)
                 _iconIndex = IconArrayMain.IndexOf(ext)
             End If
