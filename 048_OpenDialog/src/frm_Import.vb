@@ -54,19 +54,19 @@ Partial Public Class frmImport
 
                 Directory.CreateDirectory(strdrname + strnew)
 
-                ' The path is stored through SelectedItems(0). When item 0 is not selected, it is
+                ' The path is stored on the edited item. When item 0 is not selected, it is
                 ' selected only while the Tag is written.
                 If Not FileListView.Items(0).Selected Then
 
                     FileListView.Items(0).Selected = True
 
-                    FileListView.SelectedItems(0).Tag = strdrname + strnew
+                    FileListView.Items(e.Item).Tag = strdrname + strnew
 
                     FileListView.Items(0).Selected = False
 
                 Else
 
-                    FileListView.SelectedItems(0).Tag = strdrname + strnew
+                    FileListView.Items(e.Item).Tag = strdrname + strnew
 
                 End If
 
@@ -136,7 +136,7 @@ Partial Public Class frmImport
 
             Directory.CreateDirectory(strdrname & tempstr)
 
-            FileListView.SelectedItems(0).Tag = strdrname & tempstr
+            FileListView.Items(e.Item).Tag = strdrname & tempstr
 
             ' Label editing is switched off again so items can only be renamed through the
             ' new-folder path.
@@ -224,6 +224,14 @@ Partial Public Class frmImport
 
             End If
 
+            Do While FolderNameExists(strnew)
+
+                icounter = icounter + 1
+
+                strnew = My.Resources.new_folder & "(" & icounter & ")"
+
+            Loop
+
             ' Adds a backslash only when the focused path lacks one, so a root such as "C:\" does
             ' not get a doubled separator.
             If Not trvDir.FocusedNode(1).ToString().EndsWith(IO.Path.DirectorySeparatorChar) Then
@@ -295,6 +303,22 @@ Partial Public Class frmImport
         End Try
 
     End Sub
+
+    Private Function FolderNameExists(ByVal name As String) As Boolean
+
+        For Each item As ListViewItem In FileListView.Items
+
+            If item.Text.ToUpper(Cl_En) = name.ToUpper(Cl_En) Then
+
+                Return True
+
+            End If
+
+        Next
+
+        Return False
+
+    End Function
 
     Private Sub NavBarControl1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles NavBarControl1.GotFocus
 
@@ -600,16 +624,16 @@ Partial Public Class frmImport
 
             ' Compare them.
             fi = New System.IO.FileInfo(item_x.Tag.ToString())
-            ' Only these two exact attribute values count as a folder. A folder with any other
-            ' attribute, such as Hidden or ReadOnly, gets the file prefix.
-            If fi.Attributes = (FileAttributes.Directory Or FileAttributes.NotContentIndexed) Or fi.Attributes = FileAttributes.Directory Then
+            ' Any existing entry with the Directory attribute counts as a folder, whatever other
+            ' attributes, such as Hidden or ReadOnly, it has.
+            If fi.Attributes <> CType(-1, FileAttributes) AndAlso (fi.Attributes And FileAttributes.Directory) = FileAttributes.Directory Then
                 string_x = fdtag + item_x.SubItems(m_ColumnNumber).Text
             Else
                 string_x = fltag + item_x.SubItems(m_ColumnNumber).Text
             End If
 
             fi = New System.IO.FileInfo(item_y.Tag.ToString())
-            If fi.Attributes = (FileAttributes.Directory Or FileAttributes.NotContentIndexed) Or fi.Attributes = FileAttributes.Directory Then
+            If fi.Attributes <> CType(-1, FileAttributes) AndAlso (fi.Attributes And FileAttributes.Directory) = FileAttributes.Directory Then
                 string_y = fdtag + item_y.SubItems(m_ColumnNumber).Text
             Else
                 string_y = fltag + item_y.SubItems(m_ColumnNumber).Text
@@ -712,9 +736,15 @@ Module mainModule
 
                     Dim strTypeDescription As String = CStr(SubRegistryKey.GetValue(""))  'This value will return File Type Description
 
+                    SubRegistryKey.Close()
+
+                    ClassKey.Close()
+
                     Return strTypeDescription
 
                 Else
+
+                    ClassKey.Close()
 
                     Return "File"
 
