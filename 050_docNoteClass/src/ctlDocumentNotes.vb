@@ -246,15 +246,15 @@ Public Class ctlDocumentNotes
     Private Sub txtNotes_TextChanged(sender As Object, e As EventArgs) Handles txtNotes.TextChanged
         Try
             Dim vi As DevExpress.XtraEditors.ViewInfo.MemoEditViewInfo = TryCast(txtNotes.GetViewInfo(), DevExpress.XtraEditors.ViewInfo.MemoEditViewInfo)
-            Dim gCache As New DevExpress.Utils.Drawing.GraphicsCache(txtNotes.CreateGraphics())
+            Using g As System.Drawing.Graphics = txtNotes.CreateGraphics(), gCache As New DevExpress.Utils.Drawing.GraphicsCache(g)
             Dim minHeight As Integer = DirectCast(vi, DevExpress.XtraEditors.ViewInfo.IHeightAdaptable).CalcHeight(gCache, vi.MaskBoxRect.Width)
             Dim oaInfo As New DevExpress.Utils.Drawing.ObjectInfoArgs()
             oaInfo.Bounds = New Rectangle(0, 0, vi.ClientRect.Width, minHeight)
             ' CalcHeight measures text only, so the border is added back before comparing with the
             ' control height.
             Dim NeedSize As Rectangle = vi.BorderPainter.CalcBoundsByClientRectangle(oaInfo)
-            gCache.Dispose()
             txtNotes.Properties.ScrollBars = If((NeedSize.Height > txtNotes.Height), ScrollBars.Vertical, ScrollBars.None)
+            End Using
         Catch ex As Exception
             WriteLog(ex.ToString)
             If show_error Then MsgBox(ex.ToString)
