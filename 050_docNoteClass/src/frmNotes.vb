@@ -72,6 +72,8 @@ Public Class frmNotes
         Application.RaiseIdle(System.EventArgs.Empty)
     End Sub
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
+        Dim strOldNotes As String = txtNotes.Text
+        Dim blnFailed As Boolean = False
         Try
             strDetail = String.Format(My.Resources.DocumentNotes, (GetServerDate_DocNotes()), strUserName.ToUpper(Cl_En), vbNewLine)
             If btnOk.Tag = "ADD" Then
@@ -82,8 +84,8 @@ Public Class frmNotes
                     ' "b", blank line, then the older "a".
                     txtNotes.Text = strDetail & txtAddNotes.Text & vbNewLine & vbNewLine & txtNotes.Text
                 End If
-                txtAddNotes.Text = ""
                 SaveNotes(txtNotes.Text)
+                txtAddNotes.Text = ""
             ElseIf btnOk.Tag = "SAVE" Then
                 ' In SAVE mode with nothing in the add box, the edited notes are saved as they
                 ' are, without a header.
@@ -100,11 +102,14 @@ Public Class frmNotes
                 txtAddNotes.Text = ""
             End If
         Catch ex As Exception
+            txtNotes.Text = strOldNotes
+            blnFailed = True
             WriteLog(ex.ToString)
             If GalbeRio.ModMain.show_error Then MessageBox.Show(ex.ToString)
         Finally
-            ' Runs even after a failure, so a second click cannot save the same entry twice.
-            btnOk.Enabled = False
+            ' Disabled after a save, so a second click cannot save the same entry twice. After a
+            ' failure the restored text can be saved again.
+            btnOk.Enabled = blnFailed
         End Try
     End Sub
 
@@ -133,6 +138,7 @@ Public Class frmNotes
             WriteLog(ex.ToString)
             If GalbeRio.ModMain.show_error Then MessageBox.Show(ex.ToString)
             If blnTran Then objDB.RollbackTran()
+            Throw
         End Try
     End Sub
 
