@@ -110,14 +110,13 @@ Public Module Main_Module
 
                     ElseIf emailjobconfig.triggetType = TriggerType.Week Then
                         Dim d As Double = tick / 7
-                        ' Truncation keeps the text before ".", so it relies on the current
-                        ' culture writing "." as the decimal separator.
-                        Dim b As String = d.ToString().Split(New Char() {"."}).First()
+                        ' Truncation drops the fractional part, whatever the current culture.
+                        Dim b As String = Math.Truncate(d).ToString()
                         tick = b
 
                     ElseIf emailjobconfig.triggetType = TriggerType.Month Then
                         Dim d As Double = tick / 30
-                        Dim b As String = d.ToString().Split(New Char() {"."}).First()
+                        Dim b As String = Math.Truncate(d).ToString()
                         tick = b
 
                     End If
@@ -200,7 +199,7 @@ Public Module Main_Module
                     ElseIf emailjobconfig.triggetType = TriggerType.Week Then
                     ElseIf emailjobconfig.triggetType = TriggerType.Month Then
                         Dim d As Double = tick / 4
-                        Dim b As String = d.ToString().Split(New Char() {"."}).First()
+                        Dim b As String = Math.Truncate(d).ToString()
                         tick = b
 
                     End If
@@ -215,9 +214,9 @@ Public Module Main_Module
                             ElseIf emailjobconfig.triggetType = TriggerType.Month Then
                                 slotDate = dt.AddDays((i + 1) * 30)
                             End If
-                            ' Whatever the trigger type, each slot here ends up a whole number of
+                            ' For day and week triggers, each slot here ends up a whole number of
                             ' weeks after the last run day.
-                            slotDate = dt.AddDays((i + 1) * 7)
+                            If emailjobconfig.triggetType <> TriggerType.Month Then slotDate = dt.AddDays((i + 1) * 7)
                             SendEmailTime = emailjobconfig.SendEmailTime
                             If emailjobconfig.QualifyExact = True Then
                                 If emailjobconfig.SendEmailDuration = EmailDuration.After Then
@@ -391,7 +390,7 @@ Public Module Main_Module
             ' style 101. It is written in Finally, so the run is stamped even when sending failed,
             ' and the next catch-up starts from this time.
             Dim startTime = DateTime.Now.Month.ToString().PadLeft(2, "0") & "-" & DateTime.Now.Day.ToString().PadLeft(2, "0") & "-" & DateTime.Now.Year.ToString() & " " & DateTime.Now.Hour.ToString() & ":" & DateTime.Now.Minute.ToString & ":" & DateTime.Now.Second.ToString
-            objDB.cmdExecuteNonQuery("UPDATE EMAILJOBCONFIGURATION SET LASTRUNDATE = '" & startTime & "' WHERE JOBID='" & jobid & "'", Nothing, Nothing, Nothing, Nothing)
+            If objDB IsNot Nothing Then objDB.cmdExecuteNonQuery("UPDATE EMAILJOBCONFIGURATION SET LASTRUNDATE = '" & startTime & "' WHERE JOBID='" & jobid & "'", Nothing, Nothing, Nothing, Nothing)
             Application.Exit()
         End Try
     End Sub
