@@ -249,6 +249,7 @@ Public Class dvFilenameTemplateListing
                 Else
                     strFilename = strFilename.Replace("<<" + dtProp.Rows(m).Item("PROPERTYID").ToString + ">>", dtProp.Rows(m).Item("PROPERTYVALUE").ToString)
                 End If
+            Next
                 If strFilename.Contains("<<FILENAME>>") Then
                     ' Only the base name is used. For example, "scan\abc.pdf" gives "abc".
                     strFilename = strFilename.Replace("<<FILENAME>>", System.IO.Path.GetFileNameWithoutExtension(OriginalFileName))
@@ -304,7 +305,6 @@ Public Class dvFilenameTemplateListing
                 If strFilename.Contains("<<HH>>") Then
                     strFilename = strFilename.Replace("<<HH>>", Now.ToString("HH"))
                 End If
-            Next
             ' Also removes '<', '>' and ':', so any placeholder left unreplaced stays in the name
             ' without its brackets.
             For Each c As Char In System.IO.Path.GetInvalidFileNameChars()
