@@ -145,6 +145,7 @@ Public Class IndexRelations
                 chkLevel1.Enabled = False
             Else
                 txtBaseLocation.Text = openvlt.arrNamePath(0).ToString
+                chkLevel1.Enabled = True
             End If
             ' Tag holds the ID path and Text only the display name. Save writes Tag to
             ' BASELOCATION.
@@ -155,6 +156,8 @@ Public Class IndexRelations
             ElseIf CalledFrom = UsedAt.server Then
                 WriteLogError(LogLocation.Server, ex)
             End If
+        Finally
+            If openvlt IsNot Nothing Then openvlt.Dispose()
         End Try 'Try End
     End Sub
 
@@ -209,8 +212,8 @@ Public Class IndexRelations
             Else
                 dr_IndexRelations("EXT_ID") = AddtoExternalTable(dr_IndexRelations("EXT_ID").ToString)
             End If
-            ' Only Create mode adds the row. In Modify mode the found row is edited in place.
-            If OpenMode = Mode.Create Then
+            ' A newly built row is added. A found row is edited in place.
+            If dr_IndexRelations.RowState = DataRowState.Detached Then
                 _dtIndexRelations.Rows.Add(dr_IndexRelations)
             End If
             ' AcceptChanges marks every row Unchanged. After Save, RowState no longer shows which
@@ -473,7 +476,7 @@ Public Class IndexRelations
             ElseIf rdgIndexRelations.SelectedIndex = 1 Then
                 txtBaseLocation.Tag = dtIR.Rows(0).Item("BASELOCATION").ToString
                 Dim s As String = GetPath(txtBaseLocation.Tag)
-                If s.Split(">") Is "False" Then
+                If String.Equals(s.Split(">")(0), "False", StringComparison.OrdinalIgnoreCase) Then
                     txtBaseLocation.Text = ""
                 Else
                     Dim p() As String = s.Split(">")
