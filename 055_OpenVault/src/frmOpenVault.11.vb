@@ -35,8 +35,8 @@ Partial Public Class frmOpenvault
                 btnCreateLink.Enabled = False
 
                 If lvdrfl.SelectedItems.Count = 1 Then
-                    If lvdrfl.Items.Item(0).Selected = True Then
-                        lvdrfl.Items.Item(0).Selected = False
+                    If lvdrfl.SelectedItems.Item(0).Selected = True Then
+                        lvdrfl.SelectedItems.Item(0).Selected = False
                     End If
                 ElseIf lvdrfl.SelectedItems.Count > 1 Then
                     For i As Short = 0 To lvdrfl.Items.Count - 1
@@ -113,7 +113,7 @@ Partial Public Class frmOpenvault
                     End If
                     ' Only non-file items can become shortcuts, so Remove is disabled in this
                     ' popup.
-                    If CType(sender, ListView).SelectedItems.Count > 0 AndAlso CType(sender, ListView).SelectedItems.Item(0).Tag.substring(0, 2) <> "FL" Then
+                    If CType(sender, ListView).SelectedItems.Count > 0 AndAlso Not CType(sender, ListView).SelectedItems.Item(0).Tag.ToString.StartsWith("FL") Then
                         btnAdd.Enabled = True
                         btnRemove.Enabled = False
                         popMenuShortcut.ShowPopup(MousePosition)
@@ -237,7 +237,7 @@ Partial Public Class frmOpenvault
                     lvdrfl.EndUpdate()
                     Exit Sub
                 End If
-                selExt = value.Split(","c)
+                selExt = value.Split(","c).Select(Function(s As String) s.Trim.TrimStart("*"c).ToLower).ToArray
                 Dim itemcolFind As New List(Of ListViewItem)
                 ' The name is lowercased before its extension is compared with the split filter
                 ' entries.
@@ -391,7 +391,9 @@ Partial Public Class frmOpenvault
             ' The per-user "shortcut" value is an '@'-separated list, for example "DV@MW@RECENT".
             ' Side bar entries are built in list order. A missing key or value makes this line
             ' throw, and the Catch logs it, so no user shortcuts are shown.
-            strShortcut = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", True).GetValue("shortcut").Split("@")
+            Using keyShortcut As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB")
+                strShortcut = keyShortcut.GetValue("shortcut").Split("@")
+            End Using
             Dim dbRes As DataTable
             For j As Short = 0 To strShortcut.Length - 1
                 If strShortcut(j) = "DV" Then
@@ -408,10 +410,10 @@ Partial Public Class frmOpenvault
                 ElseIf strShortcut(j).Length = 10 And FileFolderRight(strShortcut(j), modOpenvault.RIGHT.READ, Nothing) Then
                     If strShortcut(j).Length = 10 Then
                         ' Quotes are doubled so the ID stays inside the SQL literal. Deleted
-                        ' folders are excluded. If no row comes back, Rows(0) throws and the Catch
-                        ' ends the loop, so later shortcuts are not added.
+                        ' folders are excluded. If no row comes back, this shortcut is skipped and
+                        ' the loop goes on.
                         dbRes = objDB.cmdDataTable("SELECT FOLDERNAME,ICONID FROM FOLDERSTRUCTURE WHERE FOLDERID='" & strShortcut(j).ToString.Replace("'", "''") & "' AND FOLDERDELETEFLAG='N'")
-                        If dbRes.Rows(0)("FOLDERNAME") <> "-1" Then
+                        If dbRes.Rows.Count > 0 AndAlso dbRes.Rows(0)("FOLDERNAME") <> "-1" Then
                             ' IndexOf returns -1 when no "AUM" entry matches the icon ID.
                             ' FillShortCut maps -1 and 0 to image 0 for IDs starting with "FD".
                             FillShortCut(CStr(dbRes.Rows(0)("FOLDERNAME")), strShortcut(j), IconArrayMain.IndexOf("AUM" & dbRes.Rows(0)("ICONID")))
@@ -497,6 +499,7 @@ Partial Public Class frmOpenvault
                 vTag1 = CType(NavBarControl1.ActiveGroup.ItemLinks.Item(j).Item, NavElement).Tag.ToString
                 If vTag1 = item1.Tag Then
                     XtraMessageBox.Show(Me, Message("A1"), strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    NavBarControl1.Items.Remove(item1)
                     Exit Sub
                 End If
             Next
@@ -504,8 +507,10 @@ Partial Public Class frmOpenvault
             ' Appending "@" & Tag keeps the format GetShortcut splits. For example, "DV@MW"
             ' becomes "DV@MW@<id>". If the value was Nothing, the result starts with an empty
             ' token, which GetShortcut matches to no branch.
-            Res = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", True).GetValue("shortcut")
-            Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", True).SetValue("shortcut", Res & "@" & item1.Tag)
+            Using keyShortcut As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", True)
+                Res = keyShortcut.GetValue("shortcut")
+                keyShortcut.SetValue("shortcut", Res & "@" & item1.Tag)
+            End Using
             ' The item is now a shortcut, so creating a link for it again is blocked.
             btnCreateLink.Enabled = False
         Catch ex As Exception
