@@ -10,16 +10,20 @@ Partial Class frmOpenvault
         Try
             modOpenvault.IntCallFrom = CType(intCallFrom1, modOpenvault.OpenVaultCallFrom)
             If modOpenvault.IntCallFrom = modOpenvault.OpenVaultCallFrom.Client OrElse modOpenvault.IntCallFrom = modOpenvault.OpenVaultCallFrom.Retention_Client Then
-                strServerName = CStr(Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", False).GetValue("Server"))
-                strInstance = CStr(Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", False).GetValue("SQLInstanceName"))
-                strDBName = CStr(Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB").GetValue("DBName"))
-                strPwd = CStr(Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB").GetValue("DBpwd"))
+                Using regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", False)
+                    strServerName = CStr(regKey.GetValue("Server"))
+                    strInstance = CStr(regKey.GetValue("SQLInstanceName"))
+                    strDBName = CStr(regKey.GetValue("DBName"))
+                    strPwd = CStr(regKey.GetValue("DBpwd"))
+                End Using
                 strPwd = GalbeRio.ModMain.DecryptString(strPwd, "", False)
             ElseIf modOpenvault.IntCallFrom = modOpenvault.OpenVaultCallFrom.Server OrElse modOpenvault.IntCallFrom = modOpenvault.OpenVaultCallFrom.Retention_Server Then
                 System.Net.Dns.GetHostName()
-                strInstance = CStr(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("SQLInstanceName"))
-                strDBName = CStr(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("DBName"))
-                strPwd = CStr(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("DVSBSa"))
+                Using regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server")
+                    strInstance = CStr(regKey.GetValue("SQLInstanceName"))
+                    strDBName = CStr(regKey.GetValue("DBName"))
+                    strPwd = CStr(regKey.GetValue("DVSBSa"))
+                End Using
                 strPwd = GalbeRio.ModMain.DecryptString(strPwd, "", False)
             End If
             strConn = GalbeRio.ModMain.GetSQLConnectionStringBuilder(strInstance, "DVSBSA", strPwd, strDBName, "True", "True", Nothing, Nothing, "True")
@@ -115,6 +119,9 @@ Partial Class frmOpenvault
                 End If
             End Try
         Catch ex As Exception
+            If btnOk Is Nothing Then
+                InitializeComponent()
+            End If
             GalbeRio.ModMain.WriteLog(ex.ToString())
             If GalbeRio.ModMain.show_error Then
                 MsgBox(ex.ToString(), MsgBoxStyle.OkOnly)
