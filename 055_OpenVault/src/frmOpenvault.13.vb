@@ -188,10 +188,14 @@ Partial Public Class frmOpenvault
                 For Idx As Int16 = NavBarControl1.ActiveGroup.ItemLinks.Count - 1 To 0 Step -1
                     strShortcutDtl = NavBarControl1.ActiveGroup.ItemLinks(Idx).Item.Tag.ToString & "@" & strShortcutDtl
                 Next
-                strShortcutDtl = strShortcutDtl.Substring(0, strShortcutDtl.Length - 1)
+                If strShortcutDtl.Length > 0 Then
+                    strShortcutDtl = strShortcutDtl.Substring(0, strShortcutDtl.Length - 1)
+                End If
                 ' The joined list replaces the "shortcut" value under the current user's registry
                 ' key.
-                Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", True).SetValue("shortcut", strShortcutDtl)
+                Using regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", True)
+                    regKey.SetValue("shortcut", strShortcutDtl)
+                End Using
             End If
         Catch ex As Exception
             WriteLog(ex.ToString)
@@ -206,12 +210,14 @@ Partial Public Class frmOpenvault
             If lvdrfl.SelectedItems.Count = 0 Then
                 Exit Sub
             End If
-            ' Only the first list item's state is tested. The button goes on when that item is a
+            ' The selected item's state is tested. The button goes on when that item is a
             ' folder or drawer outside Retention_Server mode, and any other selected item turns it
             ' off.
-            If lvdrfl.Items(0).Selected = True Then
-                If (Convert.ToString(lvdrfl.Items(0).Tag).StartsWith("FD") OrElse Convert.ToString(lvdrfl.Items(0).Tag).StartsWith("DR")) And IntCallFrom <> OpenVaultCallFrom.Retention_Server Then
+            If lvdrfl.SelectedItems(0).Selected = True Then
+                If (Convert.ToString(lvdrfl.SelectedItems(0).Tag).StartsWith("FD") OrElse Convert.ToString(lvdrfl.SelectedItems(0).Tag).StartsWith("DR")) And IntCallFrom <> OpenVaultCallFrom.Retention_Server Then
                     btnCreateLink.Enabled = True
+                Else
+                    btnCreateLink.Enabled = False
                 End If
             Else
                 btnCreateLink.Enabled = False
