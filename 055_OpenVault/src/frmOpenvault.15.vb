@@ -152,6 +152,7 @@ Partial Public Class frmOpenvault
                 lstItem.SubItems.Add(dt.Rows(i)("FFID").ToString())
                 itemcol.Add(lstItem)
             Next
+            lvdrfl.ListViewItemSorter = Nothing
             AddListviewColumns()
             lvdrfl.Items.AddRange(itemcol.ToArray)
             lvdrfl.EndUpdate()
@@ -276,6 +277,7 @@ Partial Public Class frmOpenvault
                 lstItem.SubItems.Add(dt.Rows(i)("FFID").ToString())
                 itemcol.Add(lstItem)
             Next
+            lvdrfl.ListViewItemSorter = Nothing
             AddListviewColumns()
             lvdrfl.Items.AddRange(itemcol.ToArray)
             lvdrfl.EndUpdate()
@@ -453,6 +455,7 @@ Partial Public Class frmOpenvault
             Next
             ' The list now holds folder contents, not search results.
             blnSearch = False
+            lvdrfl.ListViewItemSorter = Nothing
             AddListviewColumns()
 
             lvdrfl.Items.AddRange(itemcol.ToArray)
@@ -526,6 +529,7 @@ Partial Public Class frmOpenvault
                     SearchFor = modOpenvault.SearchFor.FOLDER
                 End If
             End If
+            frmsrcoption.Dispose()
         Catch ex As Exception
             WriteLog(ex.ToString)
             If show_error = True Then MessageBox.Show(ex.ToString)
