@@ -281,7 +281,7 @@ Partial Public Class frmOpenvault
             If dtExt_prop.Rows.Count > 0 Then
                 Dim strPrpid As String
                 strPrpid = gvProfile.GetFocusedRowCellValue("PROPERTYID")
-                FillDepenPropVal(strPrpid, repLULEdit.EditValue.ToString(), alreadyLoaded)
+                FillDepenPropVal(strPrpid, Convert.ToString(repLULEdit.EditValue), alreadyLoaded)
                 gvProfile.CloseEditor()
             End If
             If dtExt_prop.Rows.Count = 0 Then
@@ -291,7 +291,10 @@ Partial Public Class frmOpenvault
                 gvProfile.CloseEditor()
             End If
         Catch ex As Exception
-
+            WriteLog(ex.ToString)
+            If show_error = True Then
+                MsgBox(ex.ToString)
+            End If
         End Try
     End Sub
 
