@@ -196,7 +196,7 @@ Partial Public Class frmOpenvault
                                                 End If
                                             Next
 
-                                            Dim gvroindx As Integer = FindRowPropID(splitPropID(0))  ''find current property row ind
+                                            Dim gvroindx As Integer = FindRowPropID(splitPropID(i))  ''find current property row ind
                                             If (Not gvroindx = -1) Then
                                                 gvProfile.RefreshRowCell(gvroindx, gvProfile.Columns("PROPERTYVALUE"))
                                             End If
