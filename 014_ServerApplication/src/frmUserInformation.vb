@@ -10,6 +10,7 @@ Public Class frmUserInformation
     ByVal dwLogonType As Integer, _
     ByVal dwLogonProvider As Integer, _
     ByRef phToken As IntPtr) As Boolean
+    Private Declare Auto Function CloseHandle Lib "kernel32.dll" (ByVal hObject As IntPtr) As Boolean
 
     Sub New(ByVal callFor As String)
 
@@ -94,17 +95,18 @@ Public Class frmUserInformation
 
             domain = Environment.UserDomainName
 
-            pwd = txtPassword.Text.Trim
+            pwd = txtPassword.Text
 
             If LogonUser(user, domain, pwd, 2, 0, token) = False Then
                 XtraMessageBox.Show(Message("UL1"), CStr(strDVTitleServer), MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
             End If
+            CloseHandle(token)
 
             chkStatus = False
             If status = "WIN2003" Then
                 Call Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("win2003User", txtUserName.Text.Trim)
-                Call Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("win2003pwd", EncryptString(txtPassword.Text.Trim, "1m22vvv5"))
+                Call Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSB\Server").SetValue("win2003pwd", EncryptString(txtPassword.Text, "1m22vvv5"))
             End If
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Catch ex As Exception
