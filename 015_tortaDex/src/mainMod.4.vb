@@ -517,6 +517,7 @@ Partial Module mainMod
                     Loop
                     _SearchWebXML.Close()
                     fStream.Close()
+                    arrBytes = System.IO.File.ReadAllBytes(System.Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\Melranex\XML\EvlaVia_Ext720130.xml")
 
                     System.Windows.Forms.Application.DoEvents()
 
