@@ -396,7 +396,7 @@ Partial Module mainMod
                 ' 5.7. The eForm update therefore runs for releases 11.0 and later.
                 If Val(arrBuiltVersion(i)) >= 11 Then
                     If EformUpdater(arrBuiltVersion(i)) = False Then
-                        srv.ConnectionContext.RollBackTransaction()
+                        If CInt(srv.ConnectionContext.ExecuteScalar("SELECT @@TRANCOUNT")) > 0 Then srv.ConnectionContext.RollBackTransaction()
                         WriteLogServer("eForm Update failed v:" & arrBuiltVersion(i))
                         ShowUpdateLog()
                     End If
