@@ -186,7 +186,7 @@ Partial Friend Class frmWatchFolderWizard
             End If
             ' The field submenu is rebuilt even when the read failed, so it then reflects an empty
             ' field list.
-            BarSubIndex.ClearLinks()
+            ClearIndexMenuItems(BarSubIndex)
             addmenus_BarSubIndex()
         Catch ex As Exception
             WriteLogServer(ex.ToString)
