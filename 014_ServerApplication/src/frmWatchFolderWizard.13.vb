@@ -50,7 +50,7 @@ Partial Class frmWatchFolderWizard
                 ' blank in the dialog no longer appears in dsProperty. Cancelling the dialog skips
                 ' this and keeps the old set.
                 dsProperty.Tables(0).Rows.Clear()
-                Dim rowc_prop = (From N As DataRow In frm_prp.dtDV_Index Where Not N("PROPERTYVALUE").ToString Is "" Select N)
+                Dim rowc_prop = (From N As DataRow In frm_prp.dtDV_Index Where Not N("PROPERTYVALUE").ToString = "" Select N)
                 If rowc_prop.Count > 0 Then
                     For Each rows As DataRow In rowc_prop
                         Dim proid As String = rows("PROPERTYID").ToString
