@@ -288,6 +288,29 @@ Public Class EditorsUsersProfilesTests
         End Using
     End Sub
 
+    ' An advanced import whose file filter is typed as a list with a space after each comma keeps each extension with
+    ' its dot and without the space.
+    <Fact>
+    Public Sub AFilterTypedWithSpacesIsStoredAsPlainExtensions()
+        Dim source As String = Path.Combine(Path.GetTempPath(), "wf-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(source)
+        Dim name As String = "w" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim f As frmServer = Open("frmServer_trvLeft_Node9_1")
+        Using b As New Boxes(Sub(d)
+                                 Fill(d, "txtName", name, "txtwatchfolderpath", source, "txtfilter", "pdf, tif")
+                                 Finish(d)
+                             End Sub, DialogResult.Yes)
+            Click(f, "btnNewAdvImp", b)
+            Assert.Equal(".pdf,.tif", SqlServerFixture.Scalar("SELECT FILTEREXTENSION FROM WATCHFOLDER WHERE FOLDERNAME=@p0", name))
+            Focus(View(f, "gdAdvancedImport"), "FOLDERNAME", name)
+            Click(f, "btnDelAdvImp", b)
+        End Using
+        f.Dispose()
+        Using jobs As New ServiceProcess.ServiceController("MelranexJobs")
+            If jobs.Status = ServiceProcess.ServiceControllerStatus.Running Then jobs.Stop()
+        End Using
+    End Sub
+
     ' An e-mail capture job with one rule (capture all, the mail filed as PDF in a top folder), added, edited and
     ' deleted from the E-mail Capture tab. The mailbox is not reached: Next is enabled as a verified mailbox leaves it.
     ' Its password is stored encrypted and shown again when the job is edited.
