@@ -311,6 +311,44 @@ Public Class EditorsUsersProfilesTests
         End Using
     End Sub
 
+    ' An advanced import whose stored CSV sample gives a file under a folder named like its own and one longer name
+    ' before it: picking the field takes the captured root up to the folder of the watch folder's name.
+    <Fact>
+    Public Sub TheCapturedRootEndsAtTheFolderOfTheWatchFoldersName()
+        Dim source As String = Path.Combine(Path.GetTempPath(), "wf-" & Guid.NewGuid.ToString("N"), "Inbox")
+        Directory.CreateDirectory(source)
+        Dim name As String = "w" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim captured As String = Nothing
+        Dim f As frmServer = Open("frmServer_trvLeft_Node9_1")
+        Dim wizard As Action(Of Form) = Nothing
+        Using b As New Boxes(Sub(d) wizard(d), DialogResult.Yes)
+            wizard = (Sub(d)
+                          Fill(d, "txtName", name, "txtwatchfolderpath", source)
+                          Finish(d)
+                      End Sub)
+            Click(f, "btnNewAdvImp", b)
+            SqlServerFixture.Scalar("UPDATE WATCHFOLDER SET SAMPLEINDEXFILE=@p0, INDEXFILEFORMAT='CSV', INDEXFILELOCATION=0 WHERE FOLDERNAME=@p1",
+                                    Text.Encoding.ASCII.GetBytes("Path" & vbCrLf & "D:\Export\Inboxes\Inbox\a.tif" & vbCrLf), name)
+            Dim gv As GridView = View(f, "gdAdvancedImport")
+            Focus(gv, "FOLDERNAME", name)
+            wizard = (Sub(d)
+                          Dim fields As ComboBoxEdit = Boxes.Find(Of ComboBoxEdit)(d, "cmbFieldNames")
+                          fields.SelectedIndex = -1
+                          fields.SelectedIndex = 0
+                          captured = Boxes.Find(Of TextEdit)(d, "txtcapturedpath").Text
+                          d.Close()
+                      End Sub)
+            Click(f, "btnEditAdvImp", b)
+            Assert.Equal("D:\Export\Inboxes\Inbox", captured)
+            Focus(gv, "FOLDERNAME", name)
+            Click(f, "btnDelAdvImp", b)
+        End Using
+        f.Dispose()
+        Using jobs As New ServiceProcess.ServiceController("MelranexJobs")
+            If jobs.Status = ServiceProcess.ServiceControllerStatus.Running Then jobs.Stop()
+        End Using
+    End Sub
+
     ' An e-mail capture job with one rule (capture all, the mail filed as PDF in a top folder), added, edited and
     ' deleted from the E-mail Capture tab. The mailbox is not reached: Next is enabled as a verified mailbox leaves it.
     ' Its password is stored encrypted and shown again when the job is edited.
