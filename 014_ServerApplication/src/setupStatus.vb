@@ -742,12 +742,15 @@ Public Class setupStatus
         Try
             Dim timeout As TimeSpan = System.TimeSpan.FromSeconds(2)
             sqlBrowser = New ServiceProcess.ServiceController("SQLBrowser")
-            sqlBrowser.Refresh() 'SQLBrowser
-            If (sqlBrowser.Status = ServiceProcess.ServiceControllerStatus.Stopped) Then
-                sqlBrowser.Start()
-                sqlBrowser.WaitForStatus(ServiceProcess.ServiceControllerStatus.Running, timeout)
-            End If
-            sqlBrowser.Dispose()
+            Try
+                sqlBrowser.Refresh() 'SQLBrowser
+                If (sqlBrowser.Status = ServiceProcess.ServiceControllerStatus.Stopped) Then
+                    sqlBrowser.Start()
+                    sqlBrowser.WaitForStatus(ServiceProcess.ServiceControllerStatus.Running, timeout)
+                End If
+            Finally
+                sqlBrowser.Dispose()
+            End Try
         Catch ex As Exception
             WriteLogServer(ex.ToString)
             If show_error = True Then
