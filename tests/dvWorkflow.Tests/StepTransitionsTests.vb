@@ -37,4 +37,29 @@ Partial Public Class WorkflowTests
             Assert.Equal(JalraVex.AutomaticTransitionCondition.EqualTo, CType(CInt(condition), JalraVex.AutomaticTransitionCondition))
         End Using
     End Sub
+
+    ' A step whose participants are picked as it is entered may keep none while a user's transition leads to it; once
+    ' the step before moves there automatically through that transition, its save asks for participants (W47).
+    <Fact>
+    Public Sub AStepEnteredAutomaticallyNeedsParticipants()
+        Using b As New Boxes(DialogResult.OK)
+            Host()
+            Dim wf As Workflow = OneStep()
+            Dim st As New WFSteps With {.STEPID = "SI009902", .STEPNAME = "Sign", .STEPINSTRUCTIONS = "Sign it", .PARTICIPANTS = "", .ALLOWEDITPARTICIPANTS = True, .DUEBY = 2, .TRANSTYPE = "N", .ORDERNO = 2}
+            wf.Steps.Add(st)
+            wf.Steps(0).STEPTRANSITIONS(0).MOVESTOSTEP = st.STEPID
+            wf.Steps(0).AUTOTRANSTO = wf.Steps(0).STEPTRANSITIONS(0).TRANSID
+            Dim results As New List(Of DialogResult)
+            For Each auto As Boolean In {False, True}
+                wf.Steps(0).ENABLEAUTOTRANSITION = auto
+                Dim f As New frmNewWFStep(frmNewWFStep.OpenMode.EditEntry, st, wf)
+                f.Show()
+                CType(Member(f, "cmdSave"), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                results.Add(f.DialogResult)
+                f.Dispose()
+            Next
+            Assert.Equal({DialogResult.OK, DialogResult.None}, results.ToArray())
+            Assert.Equal({Msg("W47")}, b.Texts)
+        End Using
+    End Sub
 End Class
