@@ -110,7 +110,7 @@ Public Class frmNewWFStep
             Dim dtItems As New DataTable
             Dim dr As DataRow
 
-            dtItems.Columns.Add("ID")
+            dtItems.Columns.Add("ID", GetType(Integer))
             dtItems.Columns.Add("CONDITIONNAME")
             ' These IDs are the values stored in AUTOTRANSINDEXCONDITION. Text indexes get 5, 0
             ' and 6, while dates and numbers get 0 to 4. ID 0 appears in both sets.
@@ -552,7 +552,7 @@ Public Class frmNewWFStep
                         ElseIf txtIndexValue.Text.Trim = "" Then
                             XtraMessageBox.Show(Me, Message("W9A"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                             tcMain.SelectedTabPageIndex = 2
-                            lkpIndex.Focus()
+                            txtIndexValue.Focus()
                             Exit Sub
                         End If
                     End If
