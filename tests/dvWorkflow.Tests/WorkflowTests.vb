@@ -100,6 +100,22 @@ Public Class WorkflowTests
         End Using
     End Sub
 
+    ' The designer's page: three steps drawn, the second moved on the canvas, the first deleted: the old second step
+    ' starts the workflow and the third follows it.
+    <Fact>
+    Public Sub DeletingTheFirstStepKeepsTheOrderOfAMovedStep()
+        Using New Boxes(DialogResult.Yes)
+            Host()
+            Dim f As New frmWFDesigner(frmWFDesigner.OpenMode.Insert)
+            Dim ids As String() = {"Draft", "Review", "Sign"}.Select(Function(n) f.AddStep(n, "10,10,80,40")).ToArray()
+            f.EditStepGraphics(ids(1))
+            f.DeleteStep(ids(0))
+            Assert.Equal(ids(1), f.GetInitiateStep())
+            Assert.Equal(2, f.GetStepProp(ids(2)).ORDERNO)
+            f.Dispose()
+        End Using
+    End Sub
+
     <Fact>
     Public Sub DeletesTheSelectedWorkflowAfterYes()
         Using b As New Boxes(DialogResult.Yes)
