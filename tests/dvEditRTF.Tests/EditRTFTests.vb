@@ -79,4 +79,17 @@ Public Class EditRTFTests
         Assert.Null(s.Item2)
         ctl.FindForm().Close()
     End Sub
+
+    ' A document of a kind the editor does not read, opened after another: the editor is emptied and autosave stays
+    ' off, so the earlier document's text is not saved under the new file's id.
+    <Fact>
+    Public Sub ADocumentOfAnotherKindKeepsNoEarlierTextToAutosave()
+        Dim saves As New List(Of Tuple(Of DocumentSaveArg, String))
+        Dim ctl = Host(saves)
+        ctl.LoadDocument("FL00000001", "minutes.rtf")
+        ctl.LoadDocument("FL00000002", "letter.dotx")
+        Assert.Equal("", Boxes.Find(Of RichEditControl)(ctl, "rtfViewer").Text.Trim())
+        Assert.False(ctl.EnableAutoSave)
+        ctl.FindForm().Close()
+    End Sub
 End Class
