@@ -43,6 +43,21 @@ Public Class EmailSetupTests
         Assert.Contains("Subject: Test mail", Mail(n).Value)
     End Sub
 
+    ' Signed in to the Microsoft 365 server, Disconnect: the stored sign-in tokens go with the connection.
+    <Fact>
+    Public Sub DisconnectDropsTheStoredTokens()
+        SqlServerFixture.Scalar("UPDATE SERVERSETTINGS SET TAGVAL='2' WHERE TAGNAME='MAILSERVERTYPE'; UPDATE SERVERSETTINGS SET TAGVAL='True' WHERE TAGNAME='OAUTH2CONNECTED'; UPDATE SERVERSETTINGS SET TAGVAL='{""access_token"":""a1"",""refresh_token"":""r1""}' WHERE TAGNAME='OAUTH2DATA'")
+        Try
+            Dim s As Global.EmailSetup.EmailSetup = Host(New Global.EmailSetup.EmailSetup)
+            Boxes.Find(Of SimpleButton)(s, "btnConnectMailServer").PerformClick()
+            s.ParentForm.Dispose()
+            Assert.Equal("", SqlServerFixture.Scalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='OAUTH2DATA'"))
+            Assert.Equal("false", SqlServerFixture.Scalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='OAUTH2CONNECTED'"))
+        Finally
+            SqlServerFixture.Scalar("UPDATE SERVERSETTINGS SET TAGVAL='1' WHERE TAGNAME='MAILSERVERTYPE'")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub AccountSaveNeedsASenderNameAndThePasswordIsReadBack()
         Dim s As Global.EmailSetup.EmailSetup = Host(New Global.EmailSetup.EmailSetup)
