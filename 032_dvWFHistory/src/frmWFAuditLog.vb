@@ -280,7 +280,7 @@ Public Class frmWFAuditLog
             'Prepare Trigger Interval condition
             strTriggerBy = ""
             ' Index 0 adds no trigger condition. Indexes 1, 2 and 3 map to TRIGGERTYPE 1, 2 and 3,
-            ' and index 4 maps to TRIGGERTYPE 5.
+            ' and index 4 maps to TRIGGERTYPE 4.
             If cmbInitiateType.SelectedIndex = 1 Then
                 strTriggerBy = " AND (WFIM.TRIGGERTYPE =1) "
             ElseIf cmbInitiateType.SelectedIndex = 2 Then
@@ -288,7 +288,7 @@ Public Class frmWFAuditLog
             ElseIf cmbInitiateType.SelectedIndex = 3 Then
                 strTriggerBy = " AND (WFIM.TRIGGERTYPE =3) "
             ElseIf cmbInitiateType.SelectedIndex = 4 Then
-                strTriggerBy = " AND (WFIM.TRIGGERTYPE =5) "
+                strTriggerBy = " AND (WFIM.TRIGGERTYPE =4) "
             End If
 
             'Prepare Trigger by condition
