@@ -174,8 +174,8 @@ Partial Public Class frmSingatureLog
 
             If chkFrom.Checked Then
                 ' The end date gets 23:59:59 so signatures on the last chosen day are included,
-                ' for example MM-dd-yyyy to MM-dd-yyyy 23:59:59.
-                sqlStr &= " AND (S.SIGN_TIME BETWEEN '" & Format(dtpTrailFrom.EditValue, "MM-dd-yyyy") & "' AND '" & Format((dtpTrailto.EditValue), "MM-dd-yyyy ") & " 23:59:59')"
+                ' for example yyyy-MM-ddT00:00:00 to yyyy-MM-ddT23:59:59.
+                sqlStr &= " AND (S.SIGN_TIME BETWEEN '" & Format(dtpTrailFrom.EditValue, "yyyy-MM-dd") & "T00:00:00' AND '" & Format((dtpTrailto.EditValue), "yyyy-MM-dd") & "T23:59:59')"
             End If
             sqlStr &= " ORDER BY S.SIGN_TIME DESC"
 
