@@ -387,9 +387,9 @@ Public Class frmWFAuditLog
             strDates = ""
             ' The range is applied only when both dates have a value. Clearing chkFrom sets them
             ' to Nothing. The range runs from midnight of the from date to 23:59:59 of the to
-            ' date, with dates written as MM/dd/yyyy.
+            ' date, with dates written as yyyy-MM-ddThh:mm:ss.
             If ((dtpTrailFrom.EditValue = Nothing) Or (dtpTrailto.EditValue = Nothing)) = False Then
-                strDates = " AND (WFIM.INITIATEDATE BETWEEN '" + dtpTrailFrom.DateTime.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) + "' AND '" + dtpTrailto.DateTime.ToString("MM/dd/yyyy ", System.Globalization.CultureInfo.InvariantCulture) + " 23:59:59')"
+                strDates = " AND (WFIM.INITIATEDATE BETWEEN '" + dtpTrailFrom.DateTime.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) + "T00:00:00' AND '" + dtpTrailto.DateTime.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) + "T23:59:59')"
             End If
 
             'Prepare Basic
