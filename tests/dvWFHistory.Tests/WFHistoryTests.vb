@@ -49,6 +49,28 @@ Public Class WFHistoryTests
         Assert.Equal(2, runs.Rows(0).GetChildRows("WorkflowRelation1").Length)
     End Sub
 
+    ' The start-type list's API entry shows the runs an API started (TRIGGERTYPE 4).
+    <Fact>
+    Public Sub WorkflowTabShowsTheRunsStartedThroughTheAPI()
+        Dim rows As DataTable = Nothing
+        SqlServerFixture.Scalar("UPDATE WFINSTANCEMASTER_LOG SET TRIGGERTYPE=4 WHERE INSTANCEID=1")
+        Try
+            Using d As New Boxes(DialogResult.Yes)
+                d.On(Of Global.dvWFHistory.frmWFAuditLog)(
+                    Sub(f)
+                        Boxes.Find(Of DevExpress.XtraEditors.ComboBoxEdit)(f, "cmbInitiateType").SelectedIndex = 4
+                        Boxes.Find(Of Button)(f, "cmdView").PerformClick()
+                        rows = Grid(f)
+                        f.Close()
+                    End Sub)
+                Host(WF.HistoryFor.None).btnShowHistory.PerformClick()
+            End Using
+        Finally
+            SqlServerFixture.Scalar("UPDATE WFINSTANCEMASTER_LOG SET TRIGGERTYPE=1 WHERE INSTANCEID=1")
+        End Try
+        Assert.Equal({"Review", "Pay"}, rows.Rows.Cast(Of DataRow).Select(Function(r) r("STEPNAME").ToString).ToArray)
+    End Sub
+
     <Fact>
     Public Sub PrintBeforeViewSaysThereIsNothingToPrint()
         Using d As New Boxes(DialogResult.Yes)
