@@ -91,6 +91,17 @@ Public Class FilenameTemplateTests
         Assert.Equal("", List("UR0003", New DataTable, False))
     End Sub
 
+    ' A file without index values still gets the clock's placeholders filled in.
+    <Fact>
+    Public Sub ATemplateIsFilledInWithoutIndexValues()
+        SqlServerFixture.Scalar("INSERT INTO FILENAMETEMPLATE (TEMPLATETYPE,PROFILEID,FILENAME,FILENAMEIDVALUE,PUBLICPRIVATE,CREATEDBY) VALUES (2,'PF0001','Scan <<YYYY>>','Scan <<YYYY>>',0,'UR0003')")
+        Try
+            Assert.Equal("Scan " & Now.ToString("yyyy"), List("UR0003", New DataTable, True))
+        Finally
+            SqlServerFixture.Scalar("DELETE FROM FILENAMETEMPLATE WHERE CREATEDBY='UR0003'")
+        End Try
+    End Sub
+
     ' The list as 013's scanner form hosts it: its button raises DropdownButtonClick, where the form hands over the
     ' profile and its index values; the name chosen from the popup (the first row) comes back by ValueSelected.
     Private Shared Function List(ByVal user As String, ByVal values As DataTable, ByVal expectPopup As Boolean) As String
