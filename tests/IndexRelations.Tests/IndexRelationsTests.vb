@@ -53,6 +53,19 @@ Public Class IndexRelationsTests
         Assert.Equal("North", SqlServerFixture.Scalar(CStr(ext.Rows(0)("QUERY")).Replace("{PR0001}", "Acme")))
     End Sub
 
+    ' In Modify mode a rule saved into an empty rule table is kept, with its external row.
+    <Fact>
+    Public Sub ARuleSavedInModifyModeIntoAnEmptyTableIsKept()
+        Dim ctl = Host(IR.Mode.Modify)
+        Ui(Of LookUpEdit)(ctl, "lkpProfile").EditValue = "PF0002"
+        Ui(Of LookUpEdit)(ctl, "lkpMasterIndexes").EditValue = "PR0001"
+        Ui(Of LookUpEdit)(ctl, "lkpDependentIndex").EditValue = "PR0003"
+        Ui(Of SimpleButton)(ctl, "btnSave").PerformClick()
+        Assert.Equal(1, saved)
+        Assert.Equal({"PR0001", "PR0003", "PF0002"}, rules.Rows.Cast(Of DataRow).Single().ItemArray.Skip(4).Take(3).Select(Function(v) CStr(v)))
+        Assert.Equal(ext.Rows(0)("ID"), rules.Rows(0)("EXT_ID"))
+    End Sub
+
     <Fact>
     Public Sub AFolderStructureRuleLoadsForEditingAndSavesItsFolderQuery()
         rules.Rows.Add("IN00000001", "PF0001", "1", Nothing, Nothing, Nothing, Nothing, "FD00000001", "1,1", "PR0001,PR0002")
