@@ -281,7 +281,7 @@ Partial Public Class valvoTix
                 'mark that edit has been finished
                 Me.rtfViewer.EndUpdate()
                 'again set the search range for next search
-                Me.SearchRTFRange = rtfViewer.Document.CreateRange(SearchResult.CurrentResult.End, rtfViewer.Document.Range.Length)
+                Me.SearchRTFRange = rtfViewer.Document.CreateRange(SearchResult.CurrentResult.End, rtfViewer.Document.Range.End.ToInt() - SearchResult.CurrentResult.End.ToInt())
                 'if document index change we need to reset the search range
                 Me.LastRTFString = strText
 
