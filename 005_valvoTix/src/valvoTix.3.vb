@@ -209,11 +209,14 @@ Partial Public Class valvoTix
                     LastRTFString = ""
 
                 Case ViewerType.Spreadsheet : SheetViewer.BeginUpdate()
+                    Try
                     SheetViewer.LoadDocument(FilePath)
                     ' The zoom is applied inside the update block, so the sheet is drawn only once
                     ' at 85%.
                     SheetViewer.ActiveView.ZoomFactor = 0.85F
-                    SheetViewer.EndUpdate()
+                    Finally
+                        SheetViewer.EndUpdate()
+                    End Try
                     LastSSString = ""
                 Case ViewerType.PDF
                     ' Search state is reset so a search in the new document starts at the first
