@@ -108,6 +108,7 @@ Partial Public Class valvoTix
                 Case ViewerType.Sheet
 
                     Me.SheetViewer.BeginUpdate()
+                    Try
                     Select Case System.IO.Path.GetExtension(FileName).ToUpper(Cl_En)
 
                         Case ".XLS"
@@ -122,7 +123,9 @@ Partial Public Class valvoTix
                     ' Every newly loaded sheet starts at 85% zoom. This is set inside BeginUpdate
                     ' so the zoom applies before the first repaint.
                     Me.SheetViewer.ActiveView.ZoomFactor = 0.85F
-                    Me.SheetViewer.EndUpdate()
+                    Finally
+                        Me.SheetViewer.EndUpdate()
+                    End Try
                     LastSSString = ""
                     tbSSSearch1.EditValue = ""
 
