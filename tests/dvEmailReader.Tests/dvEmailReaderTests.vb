@@ -27,4 +27,27 @@ Public Class dvEmailReaderTests
         Assert.Equal(1, CType(grid.DataSource, DataTable).Rows.Count)
         f.Dispose()
     End Sub
+
+    ' An .eml handed over as a stream, as the previewer (005) does, prints with the sender's address in its header.
+    <Fact>
+    Public Sub ThePrintedHeaderKeepsTheSendersAddress()
+        Dim mail As String = "From: Ann <ann@example.org>" & vbCrLf & "To: Bob <bob@example.org>" & vbCrLf & "Subject: Invoice 43" & vbCrLf &
+            "Date: Mon, 14 Dec 2026 10:00:00 +0000" & vbCrLf & "Content-Type: text/plain" & vbCrLf & vbCrLf & "Paid." & vbCrLf
+        Dim f As New Form
+        Dim c As New Reader With {.Dock = DockStyle.Fill}
+        f.Controls.Add(c)
+        f.Show()
+        c.LoadDocument(New MemoryStream(Text.Encoding.ASCII.GetBytes(mail)), "", "invoice.eml", True)
+        Dim printed As String = Nothing
+        Using b As New Boxes
+            b.On(Of DevExpress.XtraPrinting.Preview.PrintPreviewFormEx)(Sub(p)
+                                                                          printed = p.Controls.OfType(Of TextBox)().First().Text
+                                                                          p.Close()
+                                                                      End Sub)
+            CType(GetType(Reader).GetProperty("tbPrint", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(c), DevExpress.XtraBars.BarItem).PerformClick()
+        End Using
+        Assert.Contains("ann@example.org", printed)
+        Assert.Contains("bob@example.org", printed)
+        f.Dispose()
+    End Sub
 End Class
