@@ -139,6 +139,7 @@ Public Class frmBaseLocation
                     Me.btnBrowseBaseLoc.Tag = Path.GetFileName(objOpenVault.arrIDPath(0))
                 End If
             End If
+            objOpenVault.Dispose()
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
                 WriteLogError(ModMain.LogLocation.Client, ex)
