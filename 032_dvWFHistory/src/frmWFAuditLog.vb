@@ -517,6 +517,7 @@ Public Class frmWFAuditLog
                         txtDocsLocation.Text = strfilename
                     End If
                 End If
+                objopenvault.Dispose()
             ElseIf e.Button.Kind = ButtonPredefines.Close Then
                 txtDocsLocation.Text = ""
                 strFileId = ""
