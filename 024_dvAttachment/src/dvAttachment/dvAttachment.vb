@@ -1327,6 +1327,7 @@ Public Class dvAttachment
             ' hyperlink editor from acting on its own text. e may be Nothing when the method is
             ' called directly.
             If Not e Is Nothing Then e.Handled = True
+            If objOpenVault IsNot Nothing Then objOpenVault.Dispose()
         End Try
 
     End Sub
