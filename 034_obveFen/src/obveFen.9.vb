@@ -23,10 +23,12 @@ Partial Public Class obveFen
             Dim ptrow = From n In TryCast(lkpExtraAddIndexes.Properties.DataSource, DataTable).AsEnumerable Where n("PROPERTYID") = lkpExtraAddIndexes.EditValue Select n
             If ptrow.Count > 0 Then
                 ' When several rows match, the last DATATYPE wins. When none match, strdatatype
-                ' keeps whatever it held from an earlier selection.
+                ' is cleared so no branch below refills the picker.
                 For Each ReadPTableRow In ptrow
                     strdatatype = ReadPTableRow("DATATYPE")
                 Next
+            Else
+                strdatatype = String.Empty
             End If
             If strdatatype.ToUpper(Cl_En) = "TEXT" Or strdatatype.ToUpper(Cl_En) = "STATIC" Or strdatatype.ToUpper(Cl_En) = "NUMERIC" Then
                 txtExtraAddValue.Properties.DataSource = Nothing
