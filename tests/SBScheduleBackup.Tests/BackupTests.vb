@@ -134,4 +134,27 @@ Public Class BackupTests
         Assert.Equal(before, Setting("scheduleBackupLocation"))
         Assert.False(File.Exists(Path.Combine(blocker, "backup")))
     End Sub
+
+    <Fact>
+    Public Sub DifferentialWhoseFullBackupFailsKeepsTheLastSet()
+        ' The last set recorded; the flag "manual" makes the differential run take a full backup first, and that
+        ' backup's folder cannot be made.
+        Dim key As String = "Software\Melranex\DVSB\Server"
+        Dim lastSet As String = Path.Combine(SqlServerFixture.Root, "sets", "Melranex backup 02-Feb-2021 10.00")
+        Directory.CreateDirectory(Path.Combine(lastSet, "Full"))
+        Dim blocker As String = Path.Combine(SqlServerFixture.Root, "blocker2")
+        File.WriteAllText(blocker, "")
+        Dim before As String() = {Setting("scheduleBackupLocation"), Setting("backupflag")}
+        db.SetRegistry(Registry.LocalMachine, key, "scheduleBackupLocation", lastSet)
+        db.SetRegistry(Registry.LocalMachine, key, "backupflag", "manual")
+        db.SetRegistry(Registry.LocalMachine, key, "schBackupLocation", Path.Combine(blocker, "backup"))
+        Try
+            Run("\I")
+        Finally
+            db.SetRegistry(Registry.LocalMachine, key, "schBackupLocation", Path.Combine(SqlServerFixture.Root, "backup"))
+            db.SetRegistry(Registry.LocalMachine, key, "scheduleBackupLocation", If(before(0), ""))
+            db.SetRegistry(Registry.LocalMachine, key, "backupflag", before(1))
+        End Try
+        Assert.True(Directory.Exists(Path.Combine(lastSet, "Full")))
+    End Sub
 End Class
