@@ -8,12 +8,12 @@ Public Class EmailJobWizardTests
 
     ' The wizard as 014's frmAutoEmail makes it for a new job: designer settings, then user, connection, mode and id;
     ' the messages it raises are kept in msgs.
-    Private Shared Function Host(ByVal msgs As List(Of String)) As Global.obveFen.obveFen
+    Private Shared Function Host(ByVal msgs As List(Of String), Optional ByVal id As Integer = 0) As Global.obveFen.obveFen
         Dim w As New Global.obveFen.obveFen With {.ControlUseAt = OB.MainModule.UseAt.Server, .ObjWindowScheduler = New OB.WindowsTaskScheduler}
         w.strUserID = "UR0001"
         w.ConnectionString = SqlServerFixture.ConnectionString
-        w.Mode = OB.EmailFileOpenMode.ADD
-        w.cId = 0
+        w.Mode = If(id = 0, OB.EmailFileOpenMode.ADD, OB.EmailFileOpenMode.EDIT)
+        w.cId = id
         AddHandler w.DisplayErrorMessage, Sub(s) msgs.Add(s)
         Dim f As New Form With {.Size = New System.Drawing.Size(800, 640)}
         f.Controls.Add(w)
@@ -71,6 +71,24 @@ Public Class EmailJobWizardTests
         C(Of SimpleButton)(w, "btnNext").PerformClick()
         w.ParentForm.Dispose()
         Assert.Equal({"AES14"}, msgs)
+    End Sub
+
+    ' A saved job opened again (014's Edit) and its name retyped in other letter case keeps its own name.
+    <Fact>
+    Public Sub JobRenamedOnlyInLetterCaseIsNotRefused()
+        Dim msgs As New List(Of String)
+        Dim w As Global.obveFen.obveFen = Host(msgs)
+        Rules(w, "Renewals")
+        C(Of SimpleButton)(w, "btnNext").PerformClick()
+        C(Of TextEdit)(w, "txtTo").Text = "legal@corp.example"
+        C(Of SimpleButton)(w, "btnSave").PerformClick()
+        w.ParentForm.Dispose()
+        msgs.Clear()
+        w = Host(msgs, CInt(SqlServerFixture.Scalar("SELECT JOBID FROM EMAILJOBCONFIGURATION WHERE JOBNAME=@p0", "Renewals")))
+        C(Of TextEdit)(w, "txtJobName").Text = "RENEWALS"
+        C(Of SimpleButton)(w, "btnNext").PerformClick()
+        w.ParentForm.Dispose()
+        Assert.Empty(msgs)
     End Sub
 
     <Fact>
