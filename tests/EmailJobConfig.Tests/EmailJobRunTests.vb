@@ -43,12 +43,12 @@ Public Class EmailJobRunTests
     ' A job as 034's wizard saves it: documents of Legal whose Expiry is exactly (QUALIFYEXACT) or up to 3 days
     ' ahead (before, in days), one mail per file with the file itself attached, or one consolidated mail listing them (its body as the
     ' wizard's editor stores it, HTML-encoded).
-    Private Shared Sub Job(ByVal id As Integer, ByVal exact As Boolean, ByVal consolidated As Boolean, ByVal lastRun As Object)
+    Private Shared Sub Job(ByVal id As Integer, ByVal exact As Boolean, ByVal consolidated As Boolean, ByVal lastRun As Object, Optional ByVal monthly As Boolean = False)
         Using c As New SqlConnection(SqlServerFixture.ConnectionString)
             c.Open()
             SqlServerFixture.Exec(c, "INSERT INTO EMAILJOBCONFIGURATION (JOBID,JOBNAME,FOLDERLIST,APPLYTO,RULEFORPROFILE,RULEFORINDEX,SENDEMAILDURATION,SENDEMAILTIME,SENDEMAILINTERVAL,QUALIFYEXACT,ISCONSOLIDATEEMAIL,LASTRUNDATE,FROMEMAIL,EMAILTO,SUBJECT,EMAILBODY) " &
-                "VALUES (@p0,@p1,'FD00000001',0,'PR0001','PP0001',0,3,0,@p2,@p3,@p4,'dms@corp.example','legal@corp.example','Expiry of <<File Folder Name>>',@p5)",
-                id, "Expiry" & id, exact, consolidated, If(lastRun, DBNull.Value), "Due:&lt; RepeatText &gt; &lt;&lt;File Folder Name&gt;&gt;;&lt; /RepeatText &gt;")
+                "VALUES (@p0,@p1,'FD00000001',0,'PR0001','PP0001',0,3,@p6,@p2,@p3,@p4,'dms@corp.example','legal@corp.example','Expiry of <<File Folder Name>>',@p5)",
+                id, "Expiry" & id, exact, consolidated, If(lastRun, DBNull.Value), "Due:&lt; RepeatText &gt; &lt;&lt;File Folder Name&gt;&gt;;&lt; /RepeatText &gt;", If(monthly, 1, 0))
             SqlServerFixture.Exec(c, "INSERT INTO EMAILJOBATTACHMENTS (JOBID,ATTACHMENTID,ATTACHMENTNAMEPATH) VALUES (@p0,'DYNAMICFILEFOLDERID','DYNAMICFILEFOLDERID')", id)
         End Using
         Using ts As New TaskService
@@ -56,7 +56,7 @@ Public Class EmailJobRunTests
             td.Principal.UserId = "SYSTEM"
             td.Principal.LogonType = TaskLogonType.S4U
             td.Principal.RunLevel = TaskRunLevel.Highest
-            td.Triggers.Add(New DailyTrigger(1))
+            td.Triggers.Add(If(monthly, CType(New MonthlyTrigger(), Trigger), New DailyTrigger(1)))
             td.Actions.Add(New ExecAction("dvAutoEml.exe", CStr(id), Nothing))
             ts.RootFolder.RegisterTaskDefinition("Melranex Email Job - Expiry" & id, td, TaskCreation.CreateOrUpdate, Nothing, Nothing, TaskLogonType.InteractiveToken)
         End Using
@@ -104,5 +104,20 @@ Public Class EmailJobRunTests
         Assert.Contains("deal.txt", sent(0))
         Assert.Contains("lease.txt", sent(0))
         Assert.DoesNotContain("loan.txt", sent(0))
+    End Sub
+
+    <Fact>
+    Public Sub WeeklyRuleOfAMonthlyTaskCatchesUpItsMonthlySlot()
+        ' Weeks (3 ahead, exactly) with a monthly task, last run 9 weeks ago: one month was missed, its slot 30 days
+        ' after the last run; FL4's Expiry lies 3 weeks after that slot.
+        Using c As New SqlConnection(SqlServerFixture.ConnectionString)
+            c.Open()
+            SqlServerFixture.Exec(c, "INSERT INTO CONTAINER (FILEID,FILENAME,FOLDERID,PROFID,DOCUMENT) VALUES ('FL00000004','renewal.txt','FD00000001','PR0001',@p0)", Text.Encoding.ASCII.GetBytes("text of renewal.txt"))
+            SqlServerFixture.Exec(c, "INSERT INTO FILEPROPERTIES (FILEID,PROPERTYID,PROPERTYVALUE) VALUES ('FL00000004','PP0001',@p0)", Date.Today.AddDays(-63 + 30 + 21).ToString("yyyy-MM-dd"))
+        End Using
+        Job(4, True, False, Date.Today.AddDays(-63), True)
+        Dim sent As String() = RunAndReceive(4)
+        Assert.Single(sent)
+        Assert.Contains("Subject: Expiry of Legal\renewal.txt", sent(0))
     End Sub
 End Class
