@@ -153,9 +153,9 @@ Partial Public Class frmEmailCaptureRules
                 e.Handled = True
                 Return
             Else
-                ' Text longer than 255 characters is cut to its first 254.
+                ' Text longer than 255 characters is cut to its first 255.
                 If e.DisplayValue.ToString.Length > 255 Then
-                    e.DisplayValue = e.DisplayValue.ToString.Substring(0, 254)
+                    e.DisplayValue = e.DisplayValue.ToString.Substring(0, 255)
                 End If
                 dtlkup = CType(deditLkp.Properties.DataSource, DataTable)
                 Dim dsrowcount As Integer
@@ -229,7 +229,7 @@ Partial Public Class frmEmailCaptureRules
                 Return
             Else
                 If e.DisplayValue.ToString.Length > 255 Then
-                    e.DisplayValue = e.DisplayValue.ToString.Substring(0, 254)
+                    e.DisplayValue = e.DisplayValue.ToString.Substring(0, 255)
                 End If
                 dtlkup = CType(deditLkp.Properties.DataSource, DataTable)
                 Dim dsrowcount As Integer
