@@ -307,10 +307,10 @@ Public Class frmInsertProperties_ADV
                     Exit Sub
                 End If
 
-                ' Text longer than 255 characters is cut to its first 254. For example, 300 typed
-                ' characters become 254.
+                ' Text longer than 255 characters is cut to its first 255. For example, 300 typed
+                ' characters become 255.
                 If e.DisplayValue.ToString.Length > 255 Then
-                    e.DisplayValue = e.DisplayValue.ToString.Substring(0, 254)
+                    e.DisplayValue = e.DisplayValue.ToString.Substring(0, 255)
                 End If
                 Dim dtLkp As DataTable = ledit.Properties.DataSource
                 Dim pidnew As String
