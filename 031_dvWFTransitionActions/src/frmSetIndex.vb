@@ -431,8 +431,8 @@ Public Class frmSetIndex
                 Else
                     'For setting index value through scripting other than username
                     If e.DisplayValue.ToString.Length > 255 Then
-                        ' Text over 255 characters keeps only its first 254.
-                        e.DisplayValue = e.DisplayValue.ToString.Substring(0, 254)
+                        ' Text over 255 characters keeps only its first 255.
+                        e.DisplayValue = e.DisplayValue.ToString.Substring(0, 255)
                     End If
                 End If
                 With LKPedit.Properties
