@@ -864,7 +864,7 @@ Public Class CustomFieldsControl
 
     ''' <summary>
     ''' Handles text typed into a TEXT field that is not in its list. Blank or all-space text clears
-    ''' the value. Text longer than 255 characters is cut to 254, so 300 characters become 254. The
+    ''' the value. Text longer than 255 characters is cut to 255, so 300 characters become 255. The
     ''' new entry is added only to the cached table behind the editor; nothing is written to
     ''' RTNCUSTFIELDVALUES here, and it disappears when GetLookupData clears the cache.
     ''' </summary>
@@ -882,7 +882,7 @@ Public Class CustomFieldsControl
                     e.Handled = True
                     Exit Sub
                 Else
-                    If e.DisplayValue.ToString.Length > 255 Then e.DisplayValue = e.DisplayValue.ToString.Substring(0, 254)
+                    If e.DisplayValue.ToString.Length > 255 Then e.DisplayValue = e.DisplayValue.ToString.Substring(0, 255)
                     Dim SourceTable As DataTable = ed.Properties.DataSource
                     If SourceTable.Rows.Count = 0 Then
                         nValue = 1
