@@ -267,7 +267,7 @@ Partial Public Class frmOpenvault
 
     ''' <summary>
     ''' Text typed into an index lookup that is not in its list is added to the list and taken as
-    ''' the value. Blank text clears the value; text over 255 characters keeps its first 254.
+    ''' the value. Blank text clears the value; text over 255 characters keeps its first 255.
     ''' </summary>
     Private Sub repLkpupEdit_ProcessNewValue(sender As Object, e As ProcessNewValueEventArgs) Handles repLkpupEdit_UG.ProcessNewValue
         Try
@@ -277,7 +277,7 @@ Partial Public Class frmOpenvault
                 e.Handled = True
                 Exit Sub
             End If
-            If e.DisplayValue.ToString.Length > 255 Then e.DisplayValue = e.DisplayValue.ToString.Substring(0, 254)
+            If e.DisplayValue.ToString.Length > 255 Then e.DisplayValue = e.DisplayValue.ToString.Substring(0, 255)
             Dim dtSource As DataTable = glkup.Properties.DataSource
             If dtSource.Select("[" & glkup.Properties.DisplayMember & "]='" & e.DisplayValue.ToString.Replace("'", "''") & "'").Length = 0 Then
                 Dim drNew As DataRow = dtSource.NewRow
