@@ -260,10 +260,10 @@ Partial Public Class ProfileProperty
                     e.Handled = True
                     Exit Sub
                 End If
-                ' Text longer than 255 characters is cut to its first 254, so a 300-character
-                ' entry keeps 254.
+                ' Text longer than 255 characters is cut to its first 255, so a 300-character
+                ' entry keeps 255.
                 If e.DisplayValue.ToString().Length > 255 Then
-                    e.DisplayValue = e.DisplayValue.ToString().Substring(0, 254)
+                    e.DisplayValue = e.DisplayValue.ToString().Substring(0, 255)
                 End If
                 dtSource = glkuplookup.Properties.DataSource
                 ccount = dsEmailData.Tables.Count
