@@ -105,9 +105,9 @@ Public Class frmAddStaticValue
                 e.Handled = True
                 Exit Sub
             Else
-                ' Input longer than 255 characters is cut to its first 254.
+                ' Input longer than 255 characters is cut to its first 255.
                 If e.DisplayValue.ToString.Length > 255 Then
-                    e.DisplayValue = e.DisplayValue.ToString.Substring(0, 254)
+                    e.DisplayValue = e.DisplayValue.ToString.Substring(0, 255)
                 End If
                 Dim MaxID As String
                 If _dtProp.Rows.Count = 0 Then
