@@ -110,6 +110,27 @@ Public Class DVUserTests
         f.Dispose()
     End Sub
 
+    ' Cancelling the settings that turning the directory on asks for leaves it off, without asking to turn it off.
+    <Fact>
+    Public Sub DirectoryStaysOffWhenItsSettingsAreCancelled()
+        _controlUseAt = UseAt.DC
+        SqlServerFixture.Scalar("UPDATE ADSETTINGS SET ADENABLED=0, ADPASSWORD=''")
+        Dim f As New Form
+        Dim a As New ADConfigUserControl
+        f.Controls.Add(a)
+        a.ConnectionString = SqlServerFixture.ConnectionString
+        f.Show()
+        Dim chk As CheckEdit = Boxes.Find(Of CheckEdit)(a, "chkEnableAD")
+        Using b As New Boxes(Sub(d) d.Close())
+            chk.Checked = True
+            Assert.Empty(b.Texts)
+        End Using
+        Assert.False(chk.Checked)
+        Assert.False(CBool(SqlServerFixture.Scalar("SELECT ADENABLED FROM ADSETTINGS")))
+        SqlServerFixture.Scalar("UPDATE ADSETTINGS SET ADENABLED=1, ADPASSWORD='x'")
+        f.Dispose()
+    End Sub
+
     <Fact>
     Public Sub DirectorySettingsNeedADomainAndAServerThatAnswers()
         _controlUseAt = UseAt.DC
