@@ -131,6 +131,27 @@ Public Class DVUserTests
         f.Dispose()
     End Sub
 
+    ' A client whose settings key is not written yet still opens the directory settings.
+    <Fact>
+    Public Sub DirectorySettingsOpenOnAClientWithoutItsSettingsKey()
+        Dim f As New Form
+        Dim a As New ADConfigUserControl
+        f.Controls.Add(a)
+        a.ConnectionString = SqlServerFixture.ConnectionString
+        f.Show()
+        _controlUseAt = UseAt.Client
+        Dim shown As Form = Nothing
+        Using New Boxes(Sub(d)
+                            shown = d
+                            d.Close()
+                        End Sub)
+            Boxes.Find(Of SimpleButton)(a, "cmdEditADSetting").PerformClick()
+        End Using
+        _controlUseAt = UseAt.DC
+        Assert.IsType(Of FrmActivedirectoySetting)(shown)
+        f.Dispose()
+    End Sub
+
     <Fact>
     Public Sub DirectorySettingsNeedADomainAndAServerThatAnswers()
         _controlUseAt = UseAt.DC
