@@ -186,6 +186,23 @@ Public Class DVUserTests
         p.Dispose()
     End Sub
 
+    ' A client whose settings key is not written yet still opens the password change.
+    <Fact>
+    Public Sub PasswordChangeOpensOnAClientWithoutItsSettingsKey()
+        Dim c As DVExternalUserControl = ExternalUser(2, "EU0001")
+        _controlUseAt = UseAt.Client
+        Dim shown As Form = Nothing
+        Using New Boxes(Sub(d)
+                            shown = d
+                            d.Close()
+                        End Sub)
+            Boxes.Find(Of SimpleButton)(c, "cmdChangePwd").PerformClick()
+        End Using
+        _controlUseAt = UseAt.DC
+        Assert.IsType(Of FrmChangePassword)(shown)
+        c.ParentForm.Dispose()
+    End Sub
+
     ' The user dialog as 014's FrmDVnewuser sets it up, with the licence's limits a host gives it.
     Private Shared Function UserDialog(ByVal mode As Short, ByVal uid As String, ByVal named As Integer) As DVUserControl
         Dim f As New Form
