@@ -295,9 +295,9 @@ Protected Overrides Sub OnStart(ByVal args() As String)
                         ' that passes it is 16:59.
                         If TimeSpan.Compare(TimeSpan.Parse(Now.ToString("HH:mm")), TimeSpan.Parse(strStartTime)) = 1 And TimeSpan.Compare(TimeSpan.Parse(strEndTime), TimeSpan.Parse(Now.ToString("HH:mm"))) = 1 Then
                             blnOCRStatus = True
-                        ElseIf TimeSpan.Compare(TimeSpan.Parse(Now.ToString("HH:mm")), TimeSpan.Parse(strStartTime)) = 1 And DateTime.Compare(Now, NewDateAdd(strEndTime)) <= 0 Then
+                        ElseIf TimeSpan.Compare(TimeSpan.Parse(strStartTime), TimeSpan.Parse(strEndTime)) = 1 AndAlso TimeSpan.Compare(TimeSpan.Parse(Now.ToString("HH:mm")), TimeSpan.Parse(strStartTime)) = 1 And DateTime.Compare(Now, NewDateAdd(strEndTime)) <= 0 Then
                             blnOCRStatus = True
-                        ElseIf TimeSpan.Compare(TimeSpan.Parse(strEndTime), TimeSpan.Parse(Now.ToString("HH:mm"))) = 1 And DateTime.Compare(NewDateSub(strStartTime), Now) <= 0 Then
+                        ElseIf TimeSpan.Compare(TimeSpan.Parse(strStartTime), TimeSpan.Parse(strEndTime)) = 1 AndAlso TimeSpan.Compare(TimeSpan.Parse(strEndTime), TimeSpan.Parse(Now.ToString("HH:mm"))) = 1 And DateTime.Compare(NewDateSub(strStartTime), Now) <= 0 Then
                             blnOCRStatus = True
                         End If
                         If (blnOCRStatus) Then 'run indexing
@@ -378,7 +378,7 @@ Protected Overrides Sub OnStart(ByVal args() As String)
             For iCtr = 0 To 2
                 Dim lValue2 As Long
                 lValue2 = GetCurrentUsageValue()
-                iTotal = (lValue2 - lValue1) / iWait
+                iTotal = lValue2
                 Thread.Sleep(iWait)
                 lValue1 = lValue2
             Next
@@ -392,7 +392,7 @@ Protected Overrides Sub OnStart(ByVal args() As String)
 
     Public Function GetCurrentUsageValue() As Long
         Try
-            pc.NextValue()
+            Return CLng(pc.NextValue())
         Catch ex As Exception
             WriteLogOCR(ex.ToString)
         End Try
@@ -412,13 +412,14 @@ Protected Overrides Sub OnStart(ByVal args() As String)
         Return dtNew
     End Function
     ''' <summary>
-    ''' dateCompare 1 uses the next day's day number; any other value uses today's.
+    ''' dateCompare 1 uses the next day's date; any other value uses today's.
     ''' </summary>
     Public Function NewDate(ByVal time As String, ByVal dateCompare As Integer) As DateTime
         Dim dtNew As DateTime
         Try
             If (dateCompare = 1) Then
-                dtNew = New DateTime(Now.Year, Now.Month, Now.AddDays(1).Day, CInt(time.Substring(0, 2)), CInt(time.Substring(3, 2)), 0, DateTimeKind.Local)
+                Dim dtNext As DateTime = Now.AddDays(1)
+                dtNew = New DateTime(dtNext.Year, dtNext.Month, dtNext.Day, CInt(time.Substring(0, 2)), CInt(time.Substring(3, 2)), 0, DateTimeKind.Local)
             Else
                 dtNew = New DateTime(Now.Year, Now.Month, Now.AddDays(0).Day, CInt(time.Substring(0, 2)), CInt(time.Substring(3, 2)), 0, DateTimeKind.Local)
             End If
@@ -924,7 +925,12 @@ Protected Overrides Sub OnStart(ByVal args() As String)
             pComp = pImages.Item("Comp")
             pComp.Item("Color.JPEGQuality").v = 3
             pComp.Item("Grayscale.JPEGQuality").v = 0
-            pOp.Do()
+            Try
+                pOp.Do()
+            Catch
+                pPDFDoc.Close(0&)
+                Throw
+            End Try
             pPDFDoc.WriteTo(pPDFNam)
             pPDFDoc.Close(0&)
         Catch ex As Exception
