@@ -1000,7 +1000,12 @@ Protected Overrides Sub OnStart(ByVal args() As String)
                     pOptions = pOp.Params.Root.Item("Options")
                     pOptions.Item("OutputType").v = (0)
                     ' Unlike in OCR_File, OCRNoTextPagesOnly is not set here.
-                    pOp.Do()
+                    Try
+                        pOp.Do()
+                    Catch
+                        pPDFDoc.Close(0&)
+                        Throw
+                    End Try
                     WriteLogOCR("OCR operation done")
                     pPDFDoc.WriteTo(pPDFNam)
                     pPDFDoc.Close()
