@@ -168,7 +168,8 @@ Public Class frmADUserListing
                         For Each srResults As SearchResult In results
                             uid = uid + 1
                             Dim newR As DataRow = dtuser.NewRow
-                            Dim searchInLoad As DataRow = dsUserListing.Tables("USERS").Rows.Find(srResults.GetDirectoryEntry.Properties("SAMAccountName").Value)
+                            Using de As DirectoryEntry = srResults.GetDirectoryEntry
+                            Dim searchInLoad As DataRow = dsUserListing.Tables("USERS").Rows.Find(de.Properties("SAMAccountName").Value)
                             ' UID is only a 1-based row counter for this listing, restarted on
                             ' every load.
                             newR("UID") = uid
@@ -182,12 +183,13 @@ Public Class frmADUserListing
                                 newR("CHANGE") = "0"
                             End If
 
-                            newR("USERNAME") = srResults.GetDirectoryEntry.Properties("SAMAccountName").Value
-                            newR("FULLNAME") = srResults.GetDirectoryEntry.Properties("cn").Value
+                            newR("USERNAME") = de.Properties("SAMAccountName").Value
+                            newR("FULLNAME") = de.Properties("cn").Value
                             ' When the entry has no mail attribute, Value is Nothing and the cell
                             ' holds DBNull, which the Add handler tests for. The OU branches use
                             ' ToString and store "" instead.
-                            newR("EMAIL") = srResults.GetDirectoryEntry.Properties("mail").Value
+                            newR("EMAIL") = de.Properties("mail").Value
+                            End Using
                             newR("APPRIGHT") = "NNNNNNNNNNN"
                             newR("GID") = ""
                             dtuser.Rows.Add(newR)
