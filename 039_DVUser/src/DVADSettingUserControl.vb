@@ -258,6 +258,7 @@ Public Class DVADSettingUserControl
             ElseIf _controlUseAt = UseAt.Server Then ' Server
                 WriteLogError(LogLocation.Server, ex)
             End If
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
