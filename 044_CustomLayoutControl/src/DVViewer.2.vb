@@ -327,7 +327,7 @@ Partial Public Class DVViewer
 
                 If (beforeCurrentCardRect.Contains(locPoint)) Then
                     re = New Rectangle(CInt(firstCard.Bounds.X - childView.CardHorzInterval / 2), beforeCurrentCardRect.Y + 8, 4, CInt(SeparatorHeight))
-                    Me.dropTargetPrevCardVisibleIndex = i
+                    Me.dropTargetPrevCardVisibleIndex = i - 1
                     Me.DropTargetCardVisibleIndex = -1
                     childView.InvalidateRect(lvViewInfo.Bounds)
                     Exit While
@@ -339,9 +339,10 @@ Partial Public Class DVViewer
                     currCard.Bounds.Y, lvViewInfo.ViewRects.CardsRect.Right - currCard.Bounds.Right,
                     currCard.Bounds.Height)
 
-                If (afterCurrentCardRect.Contains(locPoint)) Then
+                ' Only the last card of a wrapped row; gaps inside a row are the pair zones above.
+                If nextCard.Bounds.Y <> currCard.Bounds.Y AndAlso afterCurrentCardRect.Contains(locPoint) Then
                     re = New Rectangle(CInt(currCard.Bounds.Right + childView.CardHorzInterval / 2), afterCurrentCardRect.Y + 8, 4, CInt(SeparatorHeight))
-                    Me.dropTargetPrevCardVisibleIndex = i + 1
+                    Me.dropTargetPrevCardVisibleIndex = i
                     Me.DropTargetCardVisibleIndex = -1
                     childView.InvalidateRect(lvViewInfo.Bounds)
                     Exit While
@@ -490,6 +491,7 @@ Partial Public Class DVViewer
             For iPageID As Integer = 0 To GridView1.RowCount - 1
 
                 Dim dcView As LayoutView = TryCast(GridView1.GetDetailView(iPageID, 0), LayoutView)
+                If dcView Is Nothing Then Continue For
                 ' Cleared for each document, so the sort by page order only keeps the relative
                 ' order of pages within one document.
                 dt.Rows.Clear()
