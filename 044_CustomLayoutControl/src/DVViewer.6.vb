@@ -385,6 +385,7 @@ Partial Public Class DVViewer
                     For i As Integer = 0 To dtCopyPaste.Rows.Count - 1
 
                         Dim docid1 = CInt(dtCopyPaste.Rows(i)("DOCPAGEID"))
+                        doctable.Clear()
 
                         If dlg.blnMerge = "Before" Or dlg.blnMerge = "After" Then
 
@@ -411,7 +412,7 @@ Partial Public Class DVViewer
                         ' The query is deferred. Count and each index re-run it, so removals below
                         ' are done from the last match backwards to keep the lower indices valid.
                         Dim result = From c In ds.Tables(ChildTableName)
-                                     Where c.Item(ChildTablePKName) = docid1
+                                     Where c.Item(MasterTablePKName) = docid1
                                      Select c
 
                         If result IsNot Nothing Then
