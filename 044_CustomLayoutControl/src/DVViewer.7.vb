@@ -34,18 +34,21 @@ Partial Public Class DVViewer
             Dim j As Short
             Dim dt As New DataTable
             dt = ds.Tables(ChildTableName).Clone
-            ' dt is sorted by page order only. Pages from different documents that have the same
-            ' page number therefore end up next to each other.
-            dt.DefaultView.Sort = PageOrderFieldName
+            ' dt is sorted by document position first and then by page order, so pages from
+            ' different documents stay grouped in document order.
+            dt.Columns.Add("DocSeq", GetType(Integer))
+            dt.DefaultView.Sort = "DocSeq, " & PageOrderFieldName
             ' The new master row was added last, so the loop stops at RowCount - 2 to skip it.
             For i As Integer = GridView1.RowCount - 2 To 0 Step -1
                 Dim ChildView As LayoutView = TryCast(GridView1.GetDetailView(i, 0), LayoutView)
                 If ChildView Is Nothing Then Continue For
                 selrows = ChildView.GetSelectedRows()
+                Array.Sort(selrows)
                 Dim maxrows As Short = ChildView.SelectedRowsCount - 1
                 j = 0
                 While (j <= maxrows)
                     dt.ImportRow(ChildView.GetDataRow(selrows(j)))
+                    dt.Rows(dt.Rows.Count - 1)("DocSeq") = i
                     j += 1
                 End While
                 j = ChildView.SelectedRowsCount - 1
@@ -90,14 +93,14 @@ Partial Public Class DVViewer
             If GridView1.SelectedRowsCount <> 1 Then Return
             Dim succeedordertoInsertBlank As Double
             Dim selectedordertoInsertBlank As Double
-            ' For the first row and for the last row, the lower bound is the selected order minus
+            ' For the first row, the lower bound is the selected order minus
             ' 1, so the new document gets selected - 0.5. For example, 1 gives 0.5.
             If GridView1.FocusedRowHandle = 0 Then
                 selectedordertoInsertBlank = Convert.ToDouble(GridView1.GetRowCellValue(GridView1.FocusedRowHandle, DocOrderFieldName))
                 succeedordertoInsertBlank = selectedordertoInsertBlank - 1
             ElseIf GridView1.FocusedRowHandle + 1 = GridView1.RowCount Then
                 selectedordertoInsertBlank = Convert.ToDouble(GridView1.GetRowCellValue(GridView1.FocusedRowHandle, DocOrderFieldName))
-                succeedordertoInsertBlank = selectedordertoInsertBlank - 1
+                succeedordertoInsertBlank = Convert.ToDouble(GridView1.GetRowCellValue(GridView1.FocusedRowHandle - 1, DocOrderFieldName))
             Else
                 ' For a middle row, the new order is the midpoint between the previous row and the
                 ' focused row. For example, 1 and 2 give 1.5.
@@ -217,6 +220,10 @@ Partial Public Class DVViewer
             ' Numbering continues from the target's last page row. For example, a last page of 3
             ' followed by two moved pages gives 4 and 5.
             maxoldchildorder = CDbl(MergingDest.GetRowCellValue(MergingDest.RowCount - 1, PageOrderFieldName))
+            ' When merging into the next document, numbering ends just below the target's first page.
+            If PrevNext = MergeTo.MoveNext Then
+                maxoldchildorder = CDbl(MergingDest.GetRowCellValue(0, PageOrderFieldName)) - dt.DefaultView.Count - 1
+            End If
             ' Rows are deleted from the last one back to 0.
             For j = ChildView.RowCount - 1 To 0 Step -1
                 Dim presImage As Bitmap = TryCast(ChildView.GetRowCellValue(j, ImageFieldName), Bitmap)
@@ -225,8 +232,8 @@ Partial Public Class DVViewer
             Next
 
             Dim maxrows As Short = dt.DefaultView.Count - 1
-            ' The moved pages are always appended after the target's pages, whether the target is
-            ' the previous or the next document.
+            ' The moved pages are appended after the previous document's pages, or placed before
+            ' the next document's pages.
             For j = 0 To maxrows
                 maxoldchildorder += 1
                 Dim childRow As DataRow = ds.Tables(ChildTableName).NewRow
