@@ -496,6 +496,7 @@ Partial Public Class DVViewer
                 ' order of pages within one document.
                 dt.Rows.Clear()
                 SelectedRows = dcView.GetSelectedRows()
+                Array.Sort(SelectedRows)
 
                 For j As Integer = 0 To dcView.SelectedRowsCount - 1
                     dt.ImportRow(dcView.GetDataRow(SelectedRows(j)))
