@@ -387,6 +387,7 @@ Partial Public Class DVViewer
 
 
                 Dim rowHandles As Integer() = ctrl.GetSelectedRows()
+                Array.Sort(rowHandles)
                 ' Selected pages are deleted from the highest index down, so the handles still
                 ' waiting in rowHandles keep pointing at the same pages.
                 For i As Integer = ctrl.SelectedRowsCount - 1 To 0 Step -1
