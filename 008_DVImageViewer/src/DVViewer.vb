@@ -2056,7 +2056,7 @@ Public Class DVViewer
     End Enum
 
     ''' <summary>
-    ''' All pages of the focused document are appended to the previous or next document. The emptied
+    ''' All pages of the focused document are appended to the previous document, or put before the next document's pages. The emptied
     ''' source document row stays in the master table; DeleteAllEmptyDocument removes such empty
     ''' groups.
     ''' </summary>
@@ -2112,6 +2112,8 @@ Public Class DVViewer
             Else
                 x = 0
             End If
+            ' Merged into the next document, the pages end just below its first page, so they come first.
+            If PrevNext = MergeTo.MoveNext AndAlso mainGallery.Gallery.Groups(newItemFromIndex).Items.Count > 0 Then x = DirectCast(mainGallery.Gallery.Groups(newItemFromIndex).Items(0).Tag, PageDetails).OrderId - selectedPages.DefaultView.Count - 1
             For i As Int16 = 0 To selectedPages.DefaultView.Count - 1
                 ' Appended pages get consecutive orders after the target's last one. Example: a
                 ' last order of 4.5 and three pages give 5.5, 6.5 and 7.5. An empty target gives
