@@ -40,6 +40,17 @@ Public Class DVViewerTests
     End Sub
 
     <Fact>
+    Public Sub MergingIntoTheNextDocumentPutsThePagesBeforeItsPages()
+        Dim ds As DataSet = Nothing
+        Dim v As DVViewer = Viewer(3, ds)
+        v.SetPageFocus(1, 2)
+        v.SplitDocumentFromSelectedPage(2, "Document 2")
+        v.SetPageFocus(1, 1)
+        v.MergeDocument(DVViewer.MergeTo.MoveNext)
+        Assert.Equal({1, 2, 3}, ds.Tables("Page").Select("DocId=2", "PageOrder").Select(Function(r) CInt(r("PageId"))).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub DeletingTheSelectedPagesRemovesTheirRowsAndReportsThem()
         Dim ds As DataSet = Nothing
         Dim v As DVViewer = Viewer(2, ds)
