@@ -185,7 +185,7 @@ Module ModMain
     Public Sub AddHashTableData(ByRef hashTbl As Hashtable, StrKet As String, strVal As String)
         Try
             If hashTbl(StrKet) Is Nothing Then
-                hashTbl.Add(StrKet, strVal)
+                hashTbl(StrKet) = strVal
             End If
         Catch ex As Exception
             If GalbeRio.ModMain.show_error Then
