@@ -167,7 +167,7 @@ Module ModMain
 	Public Sub AddHashTableData(ByRef hashTbl As Hashtable, ByVal StrKet As String, ByVal strVal As String)
 		Try
 			If hashTbl(StrKet) Is Nothing Then
-				hashTbl.Add(StrKet, strVal)
+				hashTbl(StrKet) = strVal
 			End If
 		Catch ex As Exception
 			WriteLog(ex.ToString())
