@@ -76,7 +76,7 @@ Module ModMain
         Try
             ' An existing key keeps its first value; a repeated add is skipped.
             If hashTbl.Item(StrKet) Is Nothing Then
-                hashTbl.Add(StrKet, strVal)
+                hashTbl.Item(StrKet) = strVal
             End If
         Catch ex As System.Exception
             If show_error = True Then MsgBox(ex.ToString)
