@@ -280,7 +280,7 @@ Module ModMain
         Try
             ' The Hashtable indexer returns Nothing for a missing key instead of throwing.
             If hashTbl(StrKet) Is Nothing Then
-                hashTbl.Add(StrKet, strVal)
+                hashTbl(StrKet) = strVal
 
             End If
         Catch ex As Exception
