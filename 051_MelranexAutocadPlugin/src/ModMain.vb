@@ -207,10 +207,9 @@ Module ModMain
     Public Sub AddHashTableData(ByRef hashTbl As Hashtable, StrKet As String, strVal As String)
         Try
             ' A key that is already present keeps its old value and the new one is ignored. A key
-            ' stored with a Nothing value also reads as absent here, and Add then throws on the
-            ' duplicate key.
+            ' stored with a Nothing value also reads as absent here, and takes the new value.
             If hashTbl(StrKet) Is Nothing Then
-                hashTbl.Add(StrKet, strVal)
+                hashTbl(StrKet) = strVal
             End If
             Return
         Catch ex As Exception
