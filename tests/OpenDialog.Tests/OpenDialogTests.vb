@@ -84,6 +84,22 @@ Public Class OpenDialogTests
         Assert.Equal({"Reports", "sub"}, Directory.GetDirectories(dir).Select(Function(d) Path.GetFileName(d)).OrderBy(Function(n) n).ToArray)
     End Sub
 
+    <Fact>
+    Public Sub TypeFilterMatchesWholeExtensions()
+        File.WriteAllText(Path.Combine(dir, "letter.doc"), "d")
+        File.WriteAllText(Path.Combine(dir, "main.c"), "c")
+        Dim dlg As New clsOpenDialog(dir)
+        dlg.FilterPattern = "*.doc,*.rtf|Documents|*.txt|Text"
+        Dim docs As String() = Nothing
+        Show(dlg,
+            Sub(f)
+                Ctl(Of DevExpress.XtraEditors.LookUpEdit)(f, "lkupFileType").EditValue = "*.doc,*.rtf"
+                docs = Names(f)
+                Ctl(Of Button)(f, "btnCancel").PerformClick()
+            End Sub)
+        Assert.Equal({"sub", "letter.doc"}, docs)
+    End Sub
+
     ' Shows the dialog; once it is up, runs each step on a timer tick while a second timer answers message boxes.
     ' Steps wait for Shown (Mono's shown_raised): Mono makes the form Visible before Load, and Load may pump ticks
     ' (GalbeRio.CreateZeroKBFile's DoEvents on a clean profile). A failing step closes the dialog and is rethrown.
