@@ -100,6 +100,25 @@ Public Class OpenDialogTests
         Assert.Equal({"sub", "letter.doc"}, docs)
     End Sub
 
+    <Fact>
+    Public Sub NewFolderSkipsTakenDefaultNames()
+        Directory.CreateDirectory(Path.Combine(dir, "New Folder"))
+        Directory.CreateDirectory(Path.Combine(dir, "New Folder(2)"))
+        Dim dlg As New clsOpenDialog(dir)
+        Show(dlg,
+            Sub(f)
+                Ctl(Of Button)(f, "btnNew").PerformClick()
+                ' Accepts the offered name with Enter in the list's label editor (a Mono internal).
+                Dim lv = Ctl(Of ListView)(f, "lvdrfl")
+                Dim ic = GetType(ListView).GetField("item_control", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(lv)
+                Dim tb = CType(ic.GetType().GetField("edit_text_box", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(ic), TextBox)
+                Raise(tb, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+                f.Close()
+            End Sub)
+        Assert.Empty(boxes)
+        Assert.Equal({"New Folder", "New Folder(2)", "New Folder(3)", "sub"}, Directory.GetDirectories(dir).Select(Function(d) Path.GetFileName(d)).OrderBy(Function(n) n, StringComparer.Ordinal).ToArray)
+    End Sub
+
     ' Shows the dialog; once it is up, runs each step on a timer tick while a second timer answers message boxes.
     ' Steps wait for Shown (Mono's shown_raised): Mono makes the form Visible before Load, and Load may pump ticks
     ' (GalbeRio.CreateZeroKBFile's DoEvents on a clean profile). A failing step closes the dialog and is rethrown.
