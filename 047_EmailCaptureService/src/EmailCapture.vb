@@ -88,14 +88,14 @@ Public Class EmailCapture
                 Me.LastFetchOn = Nothing
                 Me.FeatchFolder = Nothing
                 Me.SSL = Nothing
-                Me.EmailRules.Dispose()
-                Me.EmailFilling.Dispose()
+                Me.EmailRules?.Dispose()
+                Me.EmailFilling?.Dispose()
 
                 Me.AttachmentProperty = Nothing
                 Me.EmailProperty = Nothing
                 Me.TotalEmail = Nothing
                 Me.TotalUnreadEmail = Nothing
-                objDBTemp.Dispose()
+                objDBTemp?.Dispose()
             End If
 
             Me.IsDisposed = True
@@ -139,13 +139,17 @@ Public Class EmailCapture
         Try
             Me.CaptureID = CaputreId
             'open registry key in hkey_local_machine
-            InstanceName = Registry.LocalMachine.OpenSubKey("Software\Melranex\TORRIVEL\Server", True).GetValue("SQLInstanceName")
+            Using serverKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Melranex\TORRIVEL\Server", True)
+                InstanceName = serverKey.GetValue("SQLInstanceName")
 
 
-            DBName = Registry.LocalMachine.OpenSubKey("Software\Melranex\TORRIVEL\Server", True).GetValue("DBName")
+                DBName = serverKey.GetValue("DBName")
+            End Using
 
 
-            TORRIVELPwd = Registry.LocalMachine.OpenSubKey("Software\Melranex\TORRIVEL\Server").GetValue("TORRIVELSa")
+            Using serverKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Melranex\TORRIVEL\Server")
+                TORRIVELPwd = serverKey.GetValue("TORRIVELSa")
+            End Using
             TORRIVELPwd = DecryptString(TORRIVELPwd, "")
 
 
@@ -302,8 +306,9 @@ Public Class EmailCapture
                     End If
 
                     If String.IsNullOrEmpty(Me.EmailFilling.AttachmentSaveLocation) And String.IsNullOrEmpty(Me.EmailFilling.EmailBodySaveLocation) Then
-                        objDBTemp.cmdExecuteNonQuery("UPDATE EMAILCAPTURE SET ISENABLE = FALSE WHERE EMAILCAPTUREID =" & CaputreId)
+                        objDBTemp.cmdExecuteNonQuery("UPDATE EMAILCAPTURE SET ISENABLE = 'FALSE' WHERE EMAILCAPTUREID =" & CaputreId)
                         Me.Dispose()
+                        Exit For
                     Else
 
                         If EmailFetchInterval > 0 Then
@@ -401,6 +406,7 @@ Public Class EmailCapture
             End If
 
         Catch ex As Exception
+            WriteLogEmail(ex.ToString())
             Return False
         End Try
     End Function
@@ -937,7 +943,6 @@ Public Class EmailCapture
                             Param.Add("PROPROPERTYVALS")
                             ParamValue.Add(DBNull.Value)
                             ParamReturn.Add(1)
-                            ParamDateType.Add(SqlDbType.NVarChar)
                             ParamDateType.Add(SqlDbType.NVarChar)
                             ParamSize.Add(10)
 
@@ -2002,11 +2007,11 @@ Public Class EmailCapture
                         Case "Received"
                             name += msg.EmailDate.ToString()
                         Case "DDMMYYYY"
-                            name = name & (Date.Now.Day.ToString()) & (Date.Now.Month.ToString()) & (Date.Now.Year.ToString())
+                            name = name & (Date.Now.Day.ToString("00")) & (Date.Now.Month.ToString("00")) & (Date.Now.Year.ToString())
                         Case "MMDDYYYY"
-                            name = name & (Date.Now.Month.ToString() & Date.Now.Day.ToString() & Date.Now.Year.ToString())
+                            name = name & (Date.Now.Month.ToString("00") & Date.Now.Day.ToString("00") & Date.Now.Year.ToString())
                         Case "YYYYMMDD"
-                            name = name & Date.Now.Year.ToString() & Date.Now.Month.ToString() & Date.Now.Day.ToString()
+                            name = name & Date.Now.Year.ToString() & Date.Now.Month.ToString("00") & Date.Now.Day.ToString("00")
                         Case "DD"
                             name = name & Date.Now.Day.ToString()
                         Case "DDD"
@@ -2022,11 +2027,11 @@ Public Class EmailCapture
                         Case "HHmmss"
                             name = name & DateTime.Now.Hour.ToString() & DateTime.Now.Minute.ToString() & DateTime.Now.Second.ToString()
                         Case "hhmmsstt"
-                            name = name & IIf(Date.Now.Hour > 11, Date.Now.Hour - 12, Date.Now.Hour) & Date.Now.Minute.ToString() & Date.Now.Second.ToString() & IIf(Date.Now.Hour > 11, "PM", "AM")
+                            name = name & IIf(Date.Now.Hour Mod 12 = 0, 12, Date.Now.Hour Mod 12) & Date.Now.Minute.ToString() & Date.Now.Second.ToString() & IIf(Date.Now.Hour > 11, "PM", "AM")
                         Case "HH"
                             name = name & Date.Now.Hour.ToString()
                         Case "hh"
-                            name = name & IIf(Date.Now.Hour > 11, Date.Now.Hour - 12, Date.Now.Hour)
+                            name = name & IIf(Date.Now.Hour Mod 12 = 0, 12, Date.Now.Hour Mod 12)
                         Case "mm"
                             name = name & Date.Now.Minute.ToString()
                         Case "ss"
