@@ -236,6 +236,7 @@ Partial Public Class frmOpenvault : Inherits DevExpress.XtraEditors.XtraForm
             Next
             ' Reset before AddListviewColumns so the drawer list gets no Path column.
             blnSearch = False
+            lvdrfl.ListViewItemSorter = Nothing
             AddListviewColumns()
             lvdrfl.Items.AddRange(itemcol.ToArray)
             lvdrfl.EndUpdate()
