@@ -169,6 +169,7 @@ MoveUpFolder:
             trvDir.SetFocusedNode(trvDir.FocusedNode.ParentNode)
             trvDir.DeleteNode(parentNode)
             lvdrfl.Clear()
+            lvdrfl.ListViewItemSorter = Nothing
             ' A parent id of "0" rebuilds the top level: the tree is cleared, drawers and vault
             ' reloaded, Up disabled, and OK enabled only for quick search and watch folder.
             If strFolderId = "0" Then
