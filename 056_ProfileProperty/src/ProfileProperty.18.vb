@@ -182,7 +182,7 @@ Partial Public Class ProfileProperty
 
 
                                             Next
-                                            Dim NrowIndex As Integer = FindRowPropID(arrp(0))
+                                            Dim NrowIndex As Integer = FindRowPropID(arrp(i))
                                             If NrowIndex <> -1 Then
                                                 gvProfile.RefreshRowCell(NrowIndex, gvProfile.Columns("PROPERTYVALUE"))
                                             End If
