@@ -345,7 +345,7 @@ Partial Public Class ProfileProperty
             If Not gdProfile.IsFocused Then Exit Sub
             Dim repedit As GridLookUpEdit = sender
             If gvProfile.GetRowCellValue(gvProfile.FocusedRowHandle, "MASKID") IsNot DBNull.Value Then
-                If repedit.EditValue.ToString() <> "" Then
+                If Convert.ToString(repedit.EditValue) <> "" Then
                     If VALIDATEMASK(CStr(repedit.EditValue), gvProfile.GetFocusedRowCellValue("EDITMASK").ToString(), defaultculture, gvProfile.GetFocusedRowCellValue("MASKTYPE").ToString(), gvProfile.GetFocusedRowCellValue("SAMPLE").ToString()) Then
                         gvProfile.ClearColumnErrors()
                     Else
@@ -357,7 +357,7 @@ Partial Public Class ProfileProperty
             End If
             If dtExt_prop.Rows.Count > 0 Then
                 Dim strpropid As String = gvProfile.GetFocusedRowCellValue("PROPERTYID")
-                FillDepenPropVal(strpropid, repedit.EditValue.ToString(), arrpropfilled)
+                FillDepenPropVal(strpropid, Convert.ToString(repedit.EditValue), arrpropfilled)
                 gvProfile.CloseEditor()
                 RaiseEvent PropValChanged(gvProfile.FocusedRowHandle, gvProfile.FocusedColumn, gvProfile.GetFocusedRowCellValue("PROPERTYVALUE"))
 
