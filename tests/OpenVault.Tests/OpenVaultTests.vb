@@ -284,6 +284,18 @@ Public Class OpenVaultTests
         Assert.Equal(shortcuts, Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB").GetValue("shortcut"))
         f.Dispose()
     End Sub
+
+    ' The PDF file type picked in Invoices: its PDF documents stay listed.
+    <Fact>
+    Public Sub FiltersTheListByThePickedFileType()
+        Dim f As frmOpenvault = Open("ONLYFILES")
+        Nav(f, "DV")
+        Pick(f, "Cabinet", True)
+        Pick(f, "Invoices", True)
+        Find(Of DevExpress.XtraEditors.LookUpEdit)(f, "lkupFileType").EditValue = "*.Pdf"
+        Assert.Contains("march.pdf", Items(f))
+        f.Dispose()
+    End Sub
 End Class
 
 ' A small vault, and the client's registry values (HKCU Software\Melranex\DVSB) that frmOpenvault reads.
