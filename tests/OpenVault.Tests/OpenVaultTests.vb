@@ -296,6 +296,23 @@ Public Class OpenVaultTests
         Assert.Contains("march.pdf", Items(f))
         f.Dispose()
     End Sub
+
+    ' A shortcut to a folder since deleted is left out; the shortcuts after it are still shown.
+    <Fact>
+    Public Sub ShowsTheShortcutsAfterADeletedFolder()
+        SqlServerFixture.Scalar("INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME,FOLDERHEADER,OWNERID,SECURITYID,ICONID,FOLDERMODIFIEDDATE,FOLDERDELETEFLAG) VALUES ('FD00000091','Old','FD00000001','UR0002','SE00000001',1,GETDATE(),'Y')")
+        Dim shortcuts As Object = Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB").GetValue("shortcut")
+        Registry.CurrentUser.CreateSubKey("Software\Melranex\DVSB").SetValue("shortcut", "DV@FD00000091@MW")
+        Try
+            Dim f As frmOpenvault = Open("QSEARCH")
+            Dim tags As IEnumerable(Of String) = Find(Of NavBarControl)(f, "NavBarControl1").Items.Cast(Of NavBarItem).Select(Function(i) CStr(i.Tag))
+            Assert.Equal({"DV", "MW"}, tags.ToArray)
+            f.Dispose()
+        Finally
+            Registry.CurrentUser.CreateSubKey("Software\Melranex\DVSB").SetValue("shortcut", shortcuts)
+            SqlServerFixture.Scalar("DELETE FROM FOLDERSTRUCTURE WHERE FOLDERID='FD00000091'")
+        End Try
+    End Sub
 End Class
 
 ' A small vault, and the client's registry values (HKCU Software\Melranex\DVSB) that frmOpenvault reads.
