@@ -35,9 +35,13 @@ Partial Public Class frmOpenvault
             ' Client modes, including a call value of 0, read the skin from the current-user hive.
             ' Server modes read it from the local-machine hive.
             If IntCallFrom = 0 OrElse IntCallFrom = OpenVaultCallFrom.Retention_Client Then
-                SkinSettings(Me, Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", False).GetValue("Skin"))
+                Using regKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", False)
+                    SkinSettings(Me, regKey.GetValue("Skin"))
+                End Using
             ElseIf IntCallFrom = OpenVaultCallFrom.Server OrElse IntCallFrom = OpenVaultCallFrom.Server OrElse IntCallFrom = OpenVaultCallFrom.Retention_Server Then
-                SkinSettings(Me, Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", False).GetValue("Skin"))
+                Using regKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", False)
+                    SkinSettings(Me, regKey.GetValue("Skin"))
+                End Using
             End If
 
             ' Saved folder search and file name defaults are loaded only when the call value is 0.
@@ -279,8 +283,10 @@ Partial Public Class frmOpenvault
 
             ' OpenSubKey returns Nothing when the key is missing. The GetValue call then throws,
             ' and the Catch below skips the rest of the load.
-            If Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", False).GetValue("OpenVault") IsNot Nothing Then
-                regPath = Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", False).GetValue("OpenVault").ToString()
+            Using regKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", False)
+                regPath = CStr(regKey.GetValue("OpenVault"))
+            End Using
+            If regPath IsNot Nothing Then
 
                 If regPath = mainNodeName Then
                     FillDrawer()
