@@ -445,20 +445,15 @@ Module modOpenvault
     End Function
     Public Sub createRegistry()
         Try
-            Dim myReg As Microsoft.Win32.RegistryKey
             ' The marker is written only when the key or its value is missing, so an existing
             ' value is left unchanged.
-            If Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB") Is Nothing Then
-                myReg = Microsoft.Win32.Registry.CurrentUser
-                With myReg
-                    .CreateSubKey("Software\Melranex\DVSB", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree).SetValue("OpenVault", "MelraNex")
-                End With
-            ElseIf Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", False).GetValue("OpenVault") Is Nothing Then
-                myReg = Microsoft.Win32.Registry.CurrentUser
-                With myReg
-                    .CreateSubKey("Software\Melranex\DVSB", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree).SetValue("OpenVault", "MelraNex")
-                End With
-            End If
+            Using myReg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB")
+                If myReg Is Nothing OrElse myReg.GetValue("OpenVault") Is Nothing Then
+                    Using newReg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Melranex\DVSB", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree)
+                        newReg.SetValue("OpenVault", "MelraNex")
+                    End Using
+                End If
+            End Using
         Catch ex As Exception
             WriteLog(ex.ToString)
             If (show_error) Then
