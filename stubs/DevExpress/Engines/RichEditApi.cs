@@ -22,6 +22,7 @@ namespace DevExpress.XtraRichEdit.API.Native
         internal SubDocument Owner { get; }
         public SubDocument BeginUpdateDocument() { return Owner; }
         public void EndUpdateDocument(SubDocument document) { }
+        public int ToInt() { return Position; }
         public override string ToString() { return Position.ToString(); }
     }
 
