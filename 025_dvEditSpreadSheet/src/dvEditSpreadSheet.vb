@@ -223,6 +223,7 @@ Partial Public Class dvEditSpreadSheet
             ' The content is fetched before any state changes. If this constructor throws, FileID,
             ' FileName and DocMode keep their old values.
             Dim fStream As New clsFileStream(FileID)
+            EnableAutoSave = False
             Me.FileID = FileID
             Me.FileName = FileName
             DocMode = DocumentMode.EditDocument
@@ -230,7 +231,8 @@ Partial Public Class dvEditSpreadSheet
             xlsViewer.BeginUpdate()
             Try
             ' The extension is compared in upper case, so ".xlsx" and ".XLSX" match alike. Any
-            ' other extension loads nothing and leaves DocumentFormat at its previous value.
+            ' other extension loads nothing, clears the sheet, leaves DocumentFormat at its previous
+            ' value and leaves autosave off.
             Select Case IO.Path.GetExtension(FileName).ToUpper(Cl_En)
                 Case ".XLS"
                     xlsViewer.LoadDocument(fStream.FileMemoryStream, DocumentFormat.Xls)
@@ -244,6 +246,9 @@ Partial Public Class dvEditSpreadSheet
                 Case ".CSV"
                     xlsViewer.LoadDocument(fStream.FileMemoryStream, DocumentFormat.Csv)
                     DocumentFormat = DocumentFormat.Csv
+                Case Else
+                    xlsViewer.CreateNewDocument()
+                    Exit Sub
             End Select
 
             Finally
