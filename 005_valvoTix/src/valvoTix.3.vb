@@ -203,8 +203,11 @@ Partial Public Class valvoTix
                 Case ViewerType.Document
                     ''txt, rtf, docm, doc, docx
                     rtfViewer.BeginUpdate()
-                    rtfViewer.LoadDocument(FilePath)
-                    rtfViewer.EndUpdate()
+                    Try
+                        rtfViewer.LoadDocument(FilePath)
+                    Finally
+                        rtfViewer.EndUpdate()
+                    End Try
 
                     LastRTFString = ""
 

@@ -71,6 +71,7 @@ Partial Public Class valvoTix
                 Case ViewerType.Documents
 
                     Me.rtfViewer.BeginUpdate()
+                    Try
                     Select Case System.IO.Path.GetExtension(FileName).ToUpper(Cl_En)
                         Case ".RTF"
                             Me.rtfViewer.LoadDocument(byteArray.FileMemoryStream, DevExpress.XtraRichEdit.DocumentFormat.Rtf)
@@ -90,7 +91,9 @@ Partial Public Class valvoTix
                             Me.rtfViewer.LoadDocument(byteArray.FileMemoryStream, DevExpress.XtraRichEdit.DocumentFormat.PlainText)
 
                     End Select
-                    Me.rtfViewer.EndUpdate()
+                    Finally
+                        Me.rtfViewer.EndUpdate()
+                    End Try
                     ' The search box and last term are cleared so the next search on the new
                     ' document starts from the top.
                     LastRTFString = ""
