@@ -145,11 +145,13 @@ Partial Public Class frmOpenvault : Inherits DevExpress.XtraEditors.XtraForm
 
                 If f_ext = "" Then
                     Return False
-                ElseIf InStr(StrFilterExt.ToUpper(Cl_En), f_ext.ToUpper(Cl_En)) > 0 Then
+                ElseIf f_ext = "*" Then
                     Return True
-                Else
-                    Return False
                 End If
+                For Each pattern As String In StrFilterExt.Split(","c)
+                    If pattern.Trim().ToUpper(Cl_En) = ("*" & f_ext).ToUpper(Cl_En) Then Return True
+                Next
+                Return False
             Else
                 ' With no filter set, every name is accepted. If an exception occurs, the function
                 ' returns False.
