@@ -203,11 +203,8 @@ Module modOpenvault
                 If Not Img Is Nothing Then
                     imgMain.Images.Add(Img)
 
-                    ' ADDICONE runs on its own MTA thread, so the combo item may appear after this
-                    ' function has returned.
-                    Dim th As New Threading.Thread(AddressOf ADDICONE)
-                    th.SetApartmentState(Threading.ApartmentState.MTA)
-                    th.Start()
+                    ' ADDICONE runs here, on the caller's thread, after the image is added.
+                    ADDICONE()
 
                     IconArrayMain.Add(ext)
                     index = IconArrayMain.IndexOf(ext)
