@@ -30,6 +30,18 @@ Partial Public Class frmServer
         End Try
     End Sub
 
+    Private trayIcons As New Dictionary(Of Integer, System.Drawing.Icon)
+
+    ''' <summary>The tray icon of an imgFolder image, made on first use and kept, so a refresh makes no new icon handle.</summary>
+    Private Function TrayIcon(ByVal imageIndex As Integer) As System.Drawing.Icon
+        If Not trayIcons.ContainsKey(imageIndex) Then
+            Using bmp As New System.Drawing.Bitmap(imgFolder.Images(imageIndex))
+                trayIcons(imageIndex) = System.Drawing.Icon.FromHandle(bmp.GetHicon)
+            End Using
+        End If
+        Return trayIcons(imageIndex)
+    End Function
+
     ''' <summary>
     ''' Shows the tray icon using image 0, the same image RefreshIcon uses when every watched
     ''' service is up.
@@ -37,9 +49,8 @@ Partial Public Class frmServer
     Private Sub showNotifyIcon()
         Try
             dvpNotifyIcon.Text = My.Resources.DVSB_ServerManager
-            ' GetHicon creates a new native icon handle on each call. RefreshIcon does the same
-            ' whenever it changes the icon.
-            dvpNotifyIcon.Icon = System.Drawing.Icon.FromHandle(New System.Drawing.Bitmap(imgFolder.Images(0)).GetHicon)
+            ' TrayIcon makes each image's icon handle once; RefreshIcon reuses it.
+            dvpNotifyIcon.Icon = TrayIcon(0)
             dvpNotifyIcon.Visible = True
             ' Exit is enabled only after the icon is visible. If any step above throws, the Catch
             ' skips this line and Exit keeps its previous state.
@@ -276,7 +287,7 @@ Partial Public Class frmServer
                             btnStopAll.ImageIndex = 41
                             btnStartAll.ImageIndex = 38
                             btnRestartAll.ImageIndex = 71
-                            dvpNotifyIcon.Icon = System.Drawing.Icon.FromHandle(New System.Drawing.Bitmap(imgFolder.Images(53)).GetHicon)
+                            dvpNotifyIcon.Icon = TrayIcon(53)
                         Else
                             ' Some down, some up: all three commands are enabled and the tray icon
                             ' is left unchanged, so it keeps the image from the last all-up or
@@ -309,7 +320,7 @@ Partial Public Class frmServer
                         btnStartAll.ImageIndex = 40
                         btnStopAll.ImageIndex = 39
                         btnRestartAll.ImageIndex = 42
-                        dvpNotifyIcon.Icon = System.Drawing.Icon.FromHandle(New System.Drawing.Bitmap(imgFolder.Images(0)).GetHicon)
+                        dvpNotifyIcon.Icon = TrayIcon(0)
                     End If
                 ElseIf (docsFileServer.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsFileServer.Status = ServiceProcess.ServiceControllerStatus.StopPending) Or (docsMISC.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsMISC.Status = ServiceProcess.ServiceControllerStatus.StopPending) Or (docsOCRSB.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsOCRSB.Status = ServiceProcess.ServiceControllerStatus.StopPending) Or (docsEmailCap.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsEmailCap.Status = ServiceProcess.ServiceControllerStatus.StopPending) Then
                     If (docsFileServer.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsFileServer.Status = ServiceProcess.ServiceControllerStatus.StopPending) And (docsMISC.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsMISC.Status = ServiceProcess.ServiceControllerStatus.StopPending) And (docsOCRSB.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsOCRSB.Status = ServiceProcess.ServiceControllerStatus.StopPending) And (docsEmailCap.Status = ServiceProcess.ServiceControllerStatus.Stopped OrElse docsEmailCap.Status = ServiceProcess.ServiceControllerStatus.StopPending) Then
@@ -326,7 +337,7 @@ Partial Public Class frmServer
                         btnStopAll.ImageIndex = 41
                         btnStartAll.ImageIndex = 38
                         btnRestartAll.ImageIndex = 71
-                        dvpNotifyIcon.Icon = System.Drawing.Icon.FromHandle(New System.Drawing.Bitmap(imgFolder.Images(53)).GetHicon)
+                        dvpNotifyIcon.Icon = TrayIcon(53)
                     Else
                         popStartSer.Enabled = True
                         popStopSer.Enabled = True
@@ -354,7 +365,7 @@ Partial Public Class frmServer
                     btnStartAll.ImageIndex = 40
                     btnStopAll.ImageIndex = 39
                     btnRestartAll.ImageIndex = 42
-                    dvpNotifyIcon.Icon = System.Drawing.Icon.FromHandle(New System.Drawing.Bitmap(imgFolder.Images(0)).GetHicon)
+                    dvpNotifyIcon.Icon = TrayIcon(0)
                 End If
 
             Else
@@ -374,7 +385,7 @@ Partial Public Class frmServer
                             btnStopAll.ImageIndex = 41
                             btnStartAll.ImageIndex = 38
                             btnRestartAll.ImageIndex = 71
-                            dvpNotifyIcon.Icon = System.Drawing.Icon.FromHandle(New System.Drawing.Bitmap(imgFolder.Images(53)).GetHicon)
+                            dvpNotifyIcon.Icon = TrayIcon(53)
                         Else
                             popStartSer.Enabled = True
                             popStopSer.Enabled = True
@@ -402,7 +413,7 @@ Partial Public Class frmServer
                         btnStartAll.ImageIndex = 40
                         btnStopAll.ImageIndex = 39
                         btnRestartAll.ImageIndex = 42
-                        dvpNotifyIcon.Icon = System.Drawing.Icon.FromHandle(New System.Drawing.Bitmap(imgFolder.Images(0)).GetHicon)
+                        dvpNotifyIcon.Icon = TrayIcon(0)
                     End If
                 Else
                     ' Smallest set: only the file server, MISC and OCR decide the state.
@@ -420,7 +431,7 @@ Partial Public Class frmServer
                             btnStopAll.ImageIndex = 41
                             btnStartAll.ImageIndex = 38
                             btnRestartAll.ImageIndex = 71
-                            dvpNotifyIcon.Icon = System.Drawing.Icon.FromHandle(New System.Drawing.Bitmap(imgFolder.Images(53)).GetHicon)
+                            dvpNotifyIcon.Icon = TrayIcon(53)
                         Else
                             popStartSer.Enabled = True
                             popStopSer.Enabled = True
@@ -448,7 +459,7 @@ Partial Public Class frmServer
                         btnStartAll.ImageIndex = 40
                         btnStopAll.ImageIndex = 39
                         btnRestartAll.ImageIndex = 42
-                        dvpNotifyIcon.Icon = System.Drawing.Icon.FromHandle(New System.Drawing.Bitmap(imgFolder.Images(0)).GetHicon)
+                        dvpNotifyIcon.Icon = TrayIcon(0)
                     End If
                 End If
             End If
@@ -487,31 +498,33 @@ Partial Public Class frmServer
                     ' cases keep the same order.
                     Start_Service(Service.SQL_Server)
                     Start_Service(Service.OCRService)
-                    ' OpenSubKey returns Nothing when the key is missing, so this line throws
+                    ' OpenSubKey returns Nothing when the key is missing, so the If below throws
                     ' unless the key exists. Opening it writable needs write access under HKLM.
-                    If Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).GetValue("OCRService") = False Then
-                        ' The value is stored as the string "True". Compared with False above, it
-                        ' no longer matches, so later starts skip this block.
-                        Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("OCRService", "True")
-                        ' Enable_OCRService runs only on the start that turns the flag on.
-                        Enable_OCRService()
+                    Using srvKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True)
+                        If srvKey.GetValue("OCRService") = False Then
+                            ' The value is stored as the string "True". Compared with False above, it
+                            ' no longer matches, so later starts skip this block.
+                            srvKey.SetValue("OCRService", "True")
+                            ' Enable_OCRService runs only on the start that turns the flag on.
+                            Enable_OCRService()
 
-                    End If
+                        End If
+                    End Using
                     gvServices.SetRowCellValue(1, "Status", My.Resources.ServiceStatus_Running)
                     gvServices.SetRowCellValue(1, "Start", ImageService.Images(10))
                     gvServices.SetRowCellValue(1, "Stopped", ImageService.Images(7))
-                    gvServices.SetRowCellValue(3, "Status", My.Resources.ServiceStatus_Running)
-                    gvServices.SetRowCellValue(3, "Start", ImageService.Images(10))
-                    gvServices.SetRowCellValue(3, "Stopped", ImageService.Images(7))
+                    gvServices.SetRowCellValue(gvServices.LocateByValue("Tag", "SQL"), "Status", My.Resources.ServiceStatus_Running)
+                    gvServices.SetRowCellValue(gvServices.LocateByValue("Tag", "SQL"), "Start", ImageService.Images(10))
+                    gvServices.SetRowCellValue(gvServices.LocateByValue("Tag", "SQL"), "Stopped", ImageService.Images(7))
                 Case "MISC"
                     Start_Service(Service.SQL_Server)
                     Start_Service(Service.Misc_Service)
                     gvServices.SetRowCellValue(2, "Status", My.Resources.ServiceStatus_Running)
                     gvServices.SetRowCellValue(2, "Start", ImageService.Images(10))
                     gvServices.SetRowCellValue(2, "Stopped", ImageService.Images(7))
-                    gvServices.SetRowCellValue(3, "Status", My.Resources.ServiceStatus_Running)
-                    gvServices.SetRowCellValue(3, "Start", ImageService.Images(10))
-                    gvServices.SetRowCellValue(3, "Stopped", ImageService.Images(7))
+                    gvServices.SetRowCellValue(gvServices.LocateByValue("Tag", "SQL"), "Status", My.Resources.ServiceStatus_Running)
+                    gvServices.SetRowCellValue(gvServices.LocateByValue("Tag", "SQL"), "Start", ImageService.Images(10))
+                    gvServices.SetRowCellValue(gvServices.LocateByValue("Tag", "SQL"), "Stopped", ImageService.Images(7))
                 Case "ALERT"
                     Start_Service(Service.DocsAlert)
                     gvServices.SetRowCellValue(3, "Status", My.Resources.ServiceStatus_Running)
@@ -578,6 +591,7 @@ Partial Public Class frmServer
             ' Runs on every exit, including the Exit Sub lines, so the next click needs a row
             ' focused again.
             gvServices.FocusedRowHandle = -1
+            DefaultCursorSB()
         End Try
 
     End Sub
