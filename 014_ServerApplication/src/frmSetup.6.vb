@@ -75,6 +75,8 @@ Partial Public Class frmSetup
         GrphcFull.CopyFromScreen(Me.Location.X, Me.Location.Y, 0, 0, New Size(rcMe.Width, rcMe.Height))
 
         bmpThisScreen.Save(Path.GetTempPath + "Melranex\" & "DVConfigSummary.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+        GrphcFull.Dispose()
+        Return bmpThisScreen
     End Function
 
     Public Function InstallWindowsSearch() As Boolean
@@ -140,11 +142,12 @@ Partial Public Class frmSetup
                             request = Nothing
 
                             If strWindows_Version IsNot String.Empty Then
-                                DownloadWindowsSearch(strWindows_Version, Application.StartupPath & "\WindowsDesktopSearch.exe")
+                                Dim blnDownloaded As Boolean = DownloadWindowsSearch(strWindows_Version, Application.StartupPath & "\WindowsDesktopSearch.exe")
                                 Application.DoEvents()
                                 If File.Exists(Application.StartupPath & "\WindowsDesktopSearch.exe") Then
                                     File.Delete(Application.StartupPath & "\WindowsDesktopSearch.exe")
                                 End If
+                                If Not blnDownloaded Then Return False
                             Else
                                 Return False
                             End If
@@ -179,11 +182,12 @@ Partial Public Class frmSetup
                             request = Nothing
 
                             If strWindows_Version IsNot String.Empty Then
-                                DownloadWindowsSearch(strWindows_Version, Application.StartupPath & "\WindowsDesktopSearch.exe")
+                                Dim blnDownloaded As Boolean = DownloadWindowsSearch(strWindows_Version, Application.StartupPath & "\WindowsDesktopSearch.exe")
                                 Application.DoEvents()
                                 If File.Exists(Application.StartupPath & "\WindowsDesktopSearch.exe") Then
                                     File.Delete(Application.StartupPath & "\WindowsDesktopSearch.exe")
                                 End If
+                                If Not blnDownloaded Then Return False
                             Else
                                 Return False
                             End If
@@ -225,11 +229,12 @@ Partial Public Class frmSetup
                             request = Nothing
 
                             If strWindows_Version IsNot String.Empty Then
-                                DownloadWindowsSearch(strWindows_Version, Application.StartupPath & "\Windows6.0.msu")
+                                Dim blnDownloaded As Boolean = DownloadWindowsSearch(strWindows_Version, Application.StartupPath & "\Windows6.0.msu")
                                 Application.DoEvents()
                                 If File.Exists(Application.StartupPath & "\Windows6.0.msu") Then
                                     File.Delete(Application.StartupPath & "\Windows6.0.msu")
                                 End If
+                                If Not blnDownloaded Then Return False
                             Else
                                 Return False
                             End If
@@ -295,6 +300,7 @@ NEXT_LINE:
                 updateproc = Process.Start(whereToSave, "/Quiet")
                 updateproc.WaitForExit()
             Catch ex As Exception
+                WriteLogServer(ex.ToString)
                 Return False
             End Try
 
@@ -363,12 +369,15 @@ NEXT_LINE:
                             MessageBox.Show(ex.ToString)
                         End If
                         blnDBExists = False
+                        orcl_conn.Dispose()
                         Return False
                     Finally
                         cmddvdb.Dispose()
                     End Try
                 End If
                 orcl_conn.Dispose()
+                ' A database holding other tables (SE20) is no success; frmSetup.4 blocks on it.
+                Return Not blnNotEmptyDb
             End If
         Catch ex As Exception
             WriteLogServer(ex.ToString)
