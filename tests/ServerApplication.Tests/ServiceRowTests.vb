@@ -68,4 +68,30 @@ Public Class ServiceRowTests
             f.Dispose()
         End Try
     End Sub
+
+    ' Change logon of a running service to LocalSystem, which the service manager refuses (ER21): the service stopped for
+    ' the change is started again.
+    <Fact>
+    Public Sub ARefusedLogonChangeStartsTheServiceAgain()
+        Dim f As New frmServer
+        f.Show()
+        Dim gd As GridControl = Boxes.Find(Of GridControl)(f, "gcServices")
+        Dim row As Integer = Rows(CType(gd.MainView, GridView), "Tag").IndexOf("ALERT")
+        Try
+            ClickCell(gd, row, "Start")
+            Assert.True(Runs())
+            Using b As New Boxes
+                b.On(Of frmSrvChangeLogon)(Sub(d)
+                                              Boxes.Find(Of DevExpress.XtraEditors.RadioGroup)(d, "rgLocalAccount").SelectedIndex = 0
+                                              Boxes.Find(Of DevExpress.XtraEditors.SimpleButton)(d, "btnOK").PerformClick()
+                                          End Sub)
+                ClickCell(gd, row, "Change")
+                Assert.Contains(b.Texts, Function(t) t.StartsWith(CStr(MainModule.GetMethod("Message").Invoke(Nothing, {"ER21"}))))
+            End Using
+            Assert.True(Runs())
+        Finally
+            If Runs() Then Process.Start("kill", File.ReadAllText(LockFile).Trim).WaitForExit()
+            f.Dispose()
+        End Try
+    End Sub
 End Class
