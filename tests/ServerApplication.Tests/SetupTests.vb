@@ -136,4 +136,27 @@ Public Class SetupTests
             End Using
         End Using
     End Sub
+
+    ' The backup page validated with a network location, then with a local one: no network flag is left (setup reads
+    ' its presence as a network backup).
+    <Fact>
+    Public Sub ALocalBackupLocationAfterANetworkOneLeavesNoNetworkFlag()
+        Dim f As New frmSetup
+        f.Show()
+        Application.DoEvents()
+        Try
+            Using New Boxes
+                Boxes.Find(Of RadioGroup)(f, "rgDocsLocation").SelectedIndex = 1
+                Boxes.Find(Of TextEdit)(f, "txtBacupLocation").Text = "\\nohost\backup"
+                f.wpbackup_Pagevalication()
+                Assert.Equal("True", CStr(Registry.LocalMachine.OpenSubKey(ServerKey).GetValue("backup_network")))
+                Boxes.Find(Of RadioGroup)(f, "rgDocsLocation").SelectedIndex = 0
+                Boxes.Find(Of TextEdit)(f, "txtBacupLocation").Text = Path.GetTempPath()
+                f.wpbackup_Pagevalication()
+            End Using
+            Assert.Null(Registry.LocalMachine.OpenSubKey(ServerKey).GetValue("backup_network"))
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
 End Class
