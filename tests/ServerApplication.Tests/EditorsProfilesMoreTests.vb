@@ -170,4 +170,19 @@ Public Class EditorsProfilesMoreTests
         End Using
         f.Dispose()
     End Sub
+
+    ' Escape in the rule's test query window cancels it, so the rule dialog takes none of the query's columns.
+    <Fact>
+    Public Sub EscapeInTheTestQueryWindowCancelsIt()
+        Dim result As DialogResult
+        Using b As New Boxes(Sub(d)
+                                 d.GetType().GetMethod("ProcessDialogKey", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(d, {Keys.Escape})
+                                 If d.Visible Then d.Close()
+                             End Sub)
+            Using q As New frmTestQuery
+                result = q.ShowDialog()
+            End Using
+        End Using
+        Assert.Equal(DialogResult.Cancel, result)
+    End Sub
 End Class
