@@ -530,7 +530,7 @@ NEXT_LINE:
                             If strBackUpLocationUNC = "" Then
                                 XtraMessageBox.Show(Message("SE24"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
                             Else
-                                txtBacupLocation.Text = strBackUpLocationUNC & txtBacupLocation.Text.Substring(2)
+                                txtBacupLocation.Text = strBackUpLocationUNC & txtBacupLocation.Text.Trim.Substring(2)
                             End If
 
                         ElseIf DriveType = "3" Or DriveType = "2" Then
