@@ -1799,11 +1799,12 @@ Public Class setupStatus
                             FileReq = Nothing
 
                             If (strFilLoc IsNot String.Empty) Then
-                                DownloadWindowsSearch(strFilLoc, Application.StartupPath & "\WindowsDesktopSearch.exe")
+                                Dim blnDownloaded As Boolean = DownloadWindowsSearch(strFilLoc, Application.StartupPath & "\WindowsDesktopSearch.exe")
                                 Application.DoEvents()
                                 If System.IO.File.Exists(Application.StartupPath & "\WindowsDesktopSearch.exe") Then
                                     System.IO.File.Delete(Application.StartupPath & "\WindowsDesktopSearch.exe")
                                 End If
+                                If Not blnDownloaded Then Return False
                             Else
                                 Return False
                             End If
@@ -1836,11 +1837,12 @@ Public Class setupStatus
                             FileReq = Nothing
 
                             If (strFilLoc IsNot String.Empty) Then
-                                DownloadWindowsSearch(strFilLoc, Application.StartupPath & "\WindowsDesktopSearch.exe")
+                                Dim blnDownloaded As Boolean = DownloadWindowsSearch(strFilLoc, Application.StartupPath & "\WindowsDesktopSearch.exe")
                                 Application.DoEvents()
                                 If System.IO.File.Exists(Application.StartupPath & "\WindowsDesktopSearch.exe") Then
                                     System.IO.File.Delete(Application.StartupPath & "\WindowsDesktopSearch.exe")
                                 End If
+                                If Not blnDownloaded Then Return False
                             Else
                                 Return False
                             End If
@@ -1876,11 +1878,12 @@ Public Class setupStatus
 
 
                     If (strFilLoc IsNot String.Empty) Then
-                        DownloadWindowsSearch(strFilLoc, Application.StartupPath & "\Windows6.0.msu")
+                        Dim blnDownloaded As Boolean = DownloadWindowsSearch(strFilLoc, Application.StartupPath & "\Windows6.0.msu")
                         Application.DoEvents()
                         If System.IO.File.Exists(Application.StartupPath & "\Windows6.0.msu") Then
                             System.IO.File.Delete(Application.StartupPath & "\Windows6.0.msu")
                         End If
+                        If Not blnDownloaded Then Return False
                     Else
                         Return False
                     End If
@@ -1929,6 +1932,7 @@ Public Class setupStatus
             Try
                 Process.Start(whereToSave, ("/Quiet")).WaitForExit()
             Catch ex As Exception
+                WriteLogServer(ex.ToString)
                 Return False
             End Try
             Return True
