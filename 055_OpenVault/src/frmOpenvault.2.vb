@@ -107,6 +107,7 @@ Partial Public Class frmOpenvault
 #End Region
 
 #Region "mruFolderSearch KeyPress"
+    Private blnSearchBusy As Boolean
     '--------------------------------------------------------------------------
     ' Date(YYYYMMDD)  : 07/07/2009
     '--------------------------------------------------------------------------
@@ -121,14 +122,16 @@ Partial Public Class frmOpenvault
         Dim arrDirection As New ArrayList
         Dim arrDbType As New ArrayList
         Dim arrSize As New ArrayList
+        If e.KeyChar = ControlChars.Cr AndAlso blnSearchBusy Then Exit Sub
         Try
             If e.KeyChar = ControlChars.Cr Then
+                blnSearchBusy = True
                 If mruSrchFldr.Properties.Buttons(0).Visible Then
                     ' The light-gray placeholder text counts as empty input. The same text
                     ' typed in another colour can still be searched.
                     If mruSrchFldr.Text.Trim <> "" And (mruSrchFldr.Text <> My.Resources.Openvault_Search Or mruSrchFldr.ForeColor <> Color.LightGray) Then
-                        If modOpenvault.Checkstring(mruSrchFldr.Text.Trim, "/\:?|<>""") Then
-                            XtraMessageBox.Show(Me, modOpenvault.Message("A140") & "' / \ : ? | < > """, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        If modOpenvault.Checkstring(mruSrchFldr.Text.Trim, "/\:|<>""") Then
+                            XtraMessageBox.Show(Me, modOpenvault.Message("A140") & "' / \ : | < > """, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Information)
                             Exit Sub
                         End If
                         ' The text is added to the dropdown before the search runs, so it is
@@ -161,7 +164,7 @@ Partial Public Class frmOpenvault
                             strFolderId = trvDir.FocusedNode.Tag.ToString
                         End If
                         arrParamName.Add("SRCHQUERY")
-                        arrParamValue.Add("%" & strSearch & "%")
+                        arrParamValue.Add(strSearch)
                         arrDirection.Add(1)
                         arrDbType.Add(SqlDbType.NVarChar)
                         arrSize.Add(strSearch.Length + 2)
@@ -195,7 +198,7 @@ Partial Public Class frmOpenvault
                         arrParamValue.Add(IIf(LookinFor = modOpenvault.LookInFor.EVERYWHERE, DBNull.Value, strFolderId))
                         arrDirection.Add(1)
                         arrDbType.Add(SqlDbType.Char)
-                        arrSize.Add(1)
+                        arrSize.Add(Math.Max(strFolderId.Length, 1))
                         arrParamName.Add("UID")
                         arrParamValue.Add(modOpenvault.strUserId)
                         arrDirection.Add(1)
@@ -303,6 +306,10 @@ Partial Public Class frmOpenvault
             WriteLog(ex.ToString)
             If show_error Then
                 MessageBox.Show(ex.ToString)
+            End If
+        Finally
+            If e.KeyChar = ControlChars.Cr Then
+                blnSearchBusy = False
             End If
         End Try
     End Sub
