@@ -64,7 +64,7 @@ Partial Public Class frmOpenvault
                     ' A favourite whose saved search is not in the visible set (deleted, or
                     ' private to someone else) matches nothing and gets no button.
                     Dim eSSn = From n In ds.Tables(0) Where n.Item("SSNO").ToString() = dtFav.Rows(i).Item("FFID").ToString() Select n
-                    If eSSn.Count > 0 AndAlso ((eSSn(0)("TYPEOFSEARCH") = 1 And eSSn(0)("SHOWCRITERIA") = "N") Or eSSn(0)("TYPEOFSEARCH") = 1) Then
+                    If eSSn.Count > 0 AndAlso ((eSSn(0)("TYPEOFSEARCH") = 1 And eSSn(0)("SHOWCRITERIA") = "N") Or eSSn(0)("TYPEOFSEARCH") = 2) Then
                         FavItem = New BarButtonItem
                         ' A single "&" in a caption would mark a keyboard mnemonic. Doubling it
                         ' makes the ampersand show as a literal character.
