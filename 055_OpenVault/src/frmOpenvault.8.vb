@@ -343,7 +343,7 @@ Partial Public Class frmOpenvault
                             ' gives "X2".
                             strfolname = System.IO.Path.GetFileName(strfolid)
                         Else
-                            strfolname = strfolid.Split("\").Last
+                            strfolname = strfolid.TrimEnd("\"c).Split("\").Last
                         End If
                         ' The quote doubling keeps the name a single SQL string literal.
                         Me.txtPath.Text = mainNodeName & "\" & objDB.cmdExecuteScalar("SELECT DBO.NAMEPATH('" & strfolname.Replace("'", "''") & "','N')", False)
