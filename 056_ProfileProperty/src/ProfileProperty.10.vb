@@ -66,6 +66,7 @@ Partial Public Class ProfileProperty
 
                 For Each drprop In drFilterdRows_FL
                     If drprop.Item("PROPERTYVALUE").ToString <> "" Then
+                        Dim blnFirstVal As Boolean = (strprid = "")
                         If strprid = "" Then
                             strprid = drprop.Item("PROPERTYID").ToString
                         Else
@@ -76,7 +77,7 @@ Partial Public Class ProfileProperty
                         ' is sent as stored.
                         If drprop.Item("ISLIVE") = True Then
                             If drprop.Item("ISMASTER") = True Then
-                                If strprval = "" Then
+                                If blnFirstVal Then
                                     If drprop.Item("DATATYPE").ToString.ToUpper(Cl_En) = "DATE" Then
                                         If drprop.Item("PROPERTYVALUE").ToString <> "" Then
                                             strprval = String_to_Date(CDate(drprop.Item("PROPERTYVALUE")))
@@ -87,10 +88,10 @@ Partial Public Class ProfileProperty
                                         strprval = CStr(drprop.Item("PROPERTYVALUE"))
                                     End If
                                 Else
-                                    strprval = strprval + "♠" + drprop.Item("PROPERTYVALUE")
+                                    strprval = strprval & "♠" & If(drprop.Item("DATATYPE").ToString.ToUpper(Cl_En) = "DATE", String_to_Date(CDate(drprop.Item("PROPERTYVALUE"))), CStr(drprop.Item("PROPERTYVALUE")))
                                 End If
                             Else
-                                If strprval = "" Then
+                                If blnFirstVal Then
                                     strprval = ""
                                 Else
                                     strprval = strprval & "♠" & ""
