@@ -308,7 +308,13 @@ Partial Public Class ProfileProperty
             Dim registrykey As Microsoft.Win32.RegistryKey
             registrykey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\MELRANEX\DVSB", False)
             Dim lang As String = ""
-            lang = registrykey.GetValue("LNCULTURE").ToString
+            If registrykey IsNot Nothing Then
+                Try
+                    lang = Convert.ToString(registrykey.GetValue("LNCULTURE"))
+                Finally
+                    registrykey.Close()
+                End Try
+            End If
             ' Only tr-TR and cs-CZ are recognised. Any other stored value gives en-US.
             Select Case lang
                 Case "tr-TR"
