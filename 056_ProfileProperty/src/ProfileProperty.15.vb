@@ -324,10 +324,11 @@ Partial Public Class ProfileProperty
                     ' Keeps the first 255 characters, e.g. a 300-character entry keeps characters
                     ' 1 to 255.
                     gvProfile.SetRowCellValue(e.RowHandle, e.Column, e.Value.ToString.Substring(0, 255))
+                    Exit Sub
                 End If
             End If
-            ' The event carries e.Value of this call, which is the value as typed, even when the
-            ' cell was just cut to 255 characters.
+            ' The event carries e.Value of this call; a cell cut to 255 characters raises it from
+            ' the nested call with the cut value.
             RaiseEvent PropValChanged(e.RowHandle, e.Column, e.Value)
             ' Focus is put back on the edited row after handlers of PropValChanged have run.
             gvProfile.FocusedRowHandle = e.RowHandle
