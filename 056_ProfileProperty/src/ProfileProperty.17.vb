@@ -71,7 +71,7 @@ Partial Public Class ProfileProperty
                                     If selrows_1.Count > 0 Then
                                         If dtresult.Rows.Count > 0 Then
                                             Dim str_datyp As String = selrows_1(0)("DATATYPE")
-                                            If selrows_1(0)("PROPERTYVALUE").ToString() = "" And Not GetLiveMasterPropIDs.Contains(arrPropIDs(i)).ToString() Then
+                                            If selrows_1(0)("PROPERTYVALUE").ToString() = "" And Not GetLiveMasterPropIDs.Contains(arrPropIDs(i)) Then
                                                 If str_datyp.ToUpperInvariant = "USERGROUP" Then
                                                     If dtresult.Rows(0)(i).ToString() <> "" Then
                                                         If Not dslkp.Tables(arrPropIDs(0)).Columns.Contains("UID") Then
@@ -191,7 +191,7 @@ Partial Public Class ProfileProperty
                                         Dim selrows_1 As DataRow() = dtprop.Select("PROPERTYID='" & arrPropIDs(i) & "'")
                                         If selrows_1.Count > 0 Then
                                             Dim str_datyp As String = selrows_1(0)("DATATYPE")
-                                            If selrows_1(0)("PROPERTYVALUE").ToString() = "" And Not GetLiveMasterPropIDs.Contains(arrPropIDs(i)).ToString() Then
+                                            If selrows_1(0)("PROPERTYVALUE").ToString() = "" And Not GetLiveMasterPropIDs.Contains(arrPropIDs(i)) Then
                                                 If str_datyp.ToUpperInvariant = "USERGROUP" Then
                                                     If dtresult.Rows(0)(i).ToString() <> "" Then
                                                         If Not dslkp.Tables(arrPropIDs(i)).Columns.Contains("UID") Then
