@@ -21,7 +21,7 @@ Partial Public Class ProfileProperty
     ''' <summary>
     ''' Inserts a new allowed value for a property through the AddStaticValue stored procedure and
     ''' returns the PVID item from returnObj. On an exception it logs and returns Nothing, so
-    ''' callers then store Nothing as the row's PID.
+    ''' callers can tell that the value was not stored.
     ''' </summary>
     Private Function AddStatcValuetoDB(strpropid As String, strpropval As String) As String
         Dim arrColNames As ArrayList = New ArrayList()
@@ -116,11 +116,13 @@ Partial Public Class ProfileProperty
                                                             ' the cached row, which keeps the cache in step with
                                                             ' the table.
                                                             Dim strpropid As String = AddStatcValuetoDB(prppid, frsadd.glkpStatic.Text.Trim)
-                                                            Dim rnewvalToAdd As DataRow = dslkpstatic.Tables(prppid).NewRow
-                                                            rnewvalToAdd("PID") = strpropid
-                                                            rnewvalToAdd("P1") = frsadd.glkpStatic.Text.Trim
-                                                            rnewvalToAdd("P2") = frsadd.glkpStatic.Text.Trim
-                                                            dslkpstatic.Tables(prppid).Rows.Add(rnewvalToAdd)
+                                                            If strpropid IsNot Nothing Then
+                                                                Dim rnewvalToAdd As DataRow = dslkpstatic.Tables(prppid).NewRow
+                                                                rnewvalToAdd("PID") = strpropid
+                                                                rnewvalToAdd("P1") = frsadd.glkpStatic.Text.Trim
+                                                                rnewvalToAdd("P2") = frsadd.glkpStatic.Text.Trim
+                                                                dslkpstatic.Tables(prppid).Rows.Add(rnewvalToAdd)
+                                                            End If
                                                             glkuplookup.EditValue = frsadd.glkpStatic.Text.Trim
                                                             gvProfile.CloseEditor()
                                                         Else
