@@ -134,7 +134,7 @@ Partial Class ProfileProperty
             Return strProfId
         End Get
         Set(ByVal strProfile As String)
-            If strProfile IsNot "" Then
+            If strProfile <> "" Then
                 strProfId = strProfile
                 lkpProfile.EditValue = strProfId
             End If
@@ -249,7 +249,7 @@ Partial Class ProfileProperty
             Return strfilenamepath
         End Get
         Set(ByVal value As String)
-            If value IsNot DBNull.Value Or value <> "" Then
+            If value <> "" Then
                 strfilenamepath = value
             Else
                 strfilenamepath = ""
@@ -276,9 +276,8 @@ Partial Class ProfileProperty
         End Get
         Set(ByVal value As Boolean)
             _GridBorerStyle = value
-            ' VB converts False to 0 and True to -1, and the view receives the BorderStyles value
-            ' with that number.
-            Me.gvProfile.BorderStyle = CType(value, BorderStyles)
+            ' True gives the view its default border and False removes the border.
+            Me.gvProfile.BorderStyle = If(value, BorderStyles.Default, BorderStyles.NoBorder)
         End Set
     End Property
     Public Property ProfProLostfocus() As Boolean
