@@ -16,6 +16,8 @@ Imports JalraVex
 Partial Public Class ProfileProperty
     Inherits System.Windows.Forms.UserControl
 
+    Private _propNameFont As Font
+
     ''' <summary>
     ''' Shared by Click and KeyPress on the picture editor in the MINUS and ADD columns. MINUS
     ''' removes an added value row or clears a named row's value, and ADD inserts a blank value row
@@ -55,7 +57,7 @@ Partial Public Class ProfileProperty
                 ' An empty PROPERTYNAME marks a value row added through ADD, not the property's
                 ' own first row.
                 If String.IsNullOrEmpty(gvProfile.GetRowCellValue(gvProfile.FocusedRowHandle, "PROPERTYNAME").ToString()) Then
-                    Dim first_reqfld_rows As EnumerableRowCollection(Of DataRow) = From n In dt Where n("PROPERTYID") Is profileselrow("PROPERTYID") Select n
+                    Dim first_reqfld_rows As EnumerableRowCollection(Of DataRow) = From n In dt Where n("PROPERTYID").Equals(profileselrow("PROPERTYID")) Select n
                     ' The row is only removed when another row shares its PROPERTYID, so a
                     ' property always keeps at least one row.
                     If first_reqfld_rows.Select(Function(n) n).Count > 1 Then
@@ -240,7 +242,12 @@ Partial Public Class ProfileProperty
                     custsize = 8.5 * _ScaleFactor
                 End If
 
-                e.Appearance.Font = New Font(e.Appearance.Font.FontFamily, custsize, FontStyle.Italic)
+                If _propNameFont Is Nothing OrElse _propNameFont.Size <> custsize OrElse _propNameFont.FontFamily.Name <> e.Appearance.Font.FontFamily.Name Then
+                    Dim oldFont As Font = _propNameFont
+                    _propNameFont = New Font(e.Appearance.Font.FontFamily, custsize, FontStyle.Italic)
+                    If oldFont IsNot Nothing Then oldFont.Dispose()
+                End If
+                e.Appearance.Font = _propNameFont
                 ' A colon is added only to non-empty names that lack one, so names that already
                 ' end in ":" are not doubled.
                 If e.DisplayText.Trim <> "" And Not e.DisplayText.Trim.EndsWith(":") Then
