@@ -236,7 +236,9 @@ Partial Public Class ProfileProperty
                 ' Icons are drawn only on the row under the mouse, tracked by MouseMove, not on
                 ' the grid's focused row.
                 If focused_row = e.RowHandle Then
-                    e.Graphics.DrawImage(New Bitmap(My.Resources.cross_2_10x10), New Rectangle(e.Bounds.X + extra, e.Bounds.Y + extra, (10 * ScaleFactor), (10 * ScaleFactor)))
+                    Using bmp As Bitmap = My.Resources.cross_2_10x10
+                        e.Graphics.DrawImage(bmp, New Rectangle(e.Bounds.X + extra, e.Bounds.Y + extra, (10 * ScaleFactor), (10 * ScaleFactor)))
+                    End Using
                 Else
                     e.DefaultDraw()
                 End If
@@ -248,14 +250,18 @@ Partial Public Class ProfileProperty
                     ' PROPERTYVALUE and the AddNew text.
                     If subFocusedView.Columns.Contains(subFocusedView.Columns("P2")) Then
                         If subFocusedView.GetRowCellValue(e.RowHandle, "P2").ToString <> "-♠♠♠" AndAlso subFocusedView.GetRowCellValue(e.RowHandle, "P2").ToString.Trim <> "" Then
-                            e.Graphics.DrawImage(New Bitmap(My.Resources.pencil_grey_10x10_new), New Rectangle(e.Bounds.X + extra, e.Bounds.Y + extra, (10 * ScaleFactor), (10 * ScaleFactor)))
+                            Using bmp As Bitmap = My.Resources.pencil_grey_10x10_new
+                                e.Graphics.DrawImage(bmp, New Rectangle(e.Bounds.X + extra, e.Bounds.Y + extra, (10 * ScaleFactor), (10 * ScaleFactor)))
+                            End Using
                         Else
                             e.DefaultDraw()
                         End If
                     Else
                         If subFocusedView.Columns.Contains(subFocusedView.Columns("PROPERTYVALUE")) Then
                             If subFocusedView.GetRowCellValue(e.RowHandle, "PROPERTYVALUE").ToString <> My.Resources.AddNew AndAlso subFocusedView.GetRowCellValue(e.RowHandle, "PROPERTYVALUE").ToString.Trim <> "" Then
-                                e.Graphics.DrawImage(New Bitmap(My.Resources.pencil_grey_10x10_new), New Rectangle(e.Bounds.X + extra, e.Bounds.Y + extra, (10 * ScaleFactor), (10 * ScaleFactor)))
+                                Using bmp As Bitmap = My.Resources.pencil_grey_10x10_new
+                                    e.Graphics.DrawImage(bmp, New Rectangle(e.Bounds.X + extra, e.Bounds.Y + extra, (10 * ScaleFactor), (10 * ScaleFactor)))
+                                End Using
                             Else
                                 e.DefaultDraw()
                             End If
