@@ -30,13 +30,17 @@ Partial Public Class ProfileProperty
             If info.HitTest = DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitTest.RowCell Then
                 If info.Column.FieldName = "Delete" Then
                     focused_row = View.FocusedRowHandle
-                    ' The row is matched on both PID and its P1 text, with single quotes doubled
-                    ' so values containing an apostrophe still form valid SQL literals.
-                    ObjDB.cmdExecuteNonQuery("DELETE FROM PROPERTYVALUE WHERE PID='" & View.GetRowCellValue(info.RowHandle, "PID").ToString.Replace("'", "''") & "' AND PROPERTYVALUE='" & View.GetRowCellValue(info.RowHandle, "P1").ToString.Replace("'", "''") & "'")
-                    View.DeleteRow(info.RowHandle)
-                    ' Without AcceptChanges the removed row would stay in the table as a pending
-                    ' deletion.
-                    TryCast(View.DataSource, DataView).Table.AcceptChanges()
+                    If Applicationright(APPRIGHT.CREATEPROFILEPROPERTY) Then
+                        ' The row is matched on both PID and its P1 text, with single quotes doubled
+                        ' so values containing an apostrophe still form valid SQL literals.
+                        ObjDB.cmdExecuteNonQuery("DELETE FROM PROPERTYVALUE WHERE PID='" & View.GetRowCellValue(info.RowHandle, "PID").ToString.Replace("'", "''") & "' AND PROPERTYVALUE='" & View.GetRowCellValue(info.RowHandle, "P1").ToString.Replace("'", "''") & "'")
+                        View.DeleteRow(info.RowHandle)
+                        ' Without AcceptChanges the removed row would stay in the table as a pending
+                        ' deletion.
+                        TryCast(View.DataSource, DataView).Table.AcceptChanges()
+                    Else
+                        XtraMessageBox.Show(My.Resources.Err_Insufficientrights_Static, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    End If
                 ElseIf info.Column.FieldName = "Edit" Then
                     focused_row = View.FocusedRowHandle
                     Dim p1Column As String = "P1"
@@ -56,9 +60,9 @@ Partial Public Class ProfileProperty
                             If View.Columns.Contains(View.Columns("PID")) Then
                                 PropId = View.GetRowCellValue(info.RowHandle, "PID").ToString.Trim
                             Else
-                                ' Without a PID column the key is found by the value text alone,
-                                ' taking whatever the scalar returns.
-                                PropId = ObjDB.cmdExecuteScalar("SELECT PID FROM PROPERTYVALUE WHERE PROPERTYVALUE='" & OldValue.Replace("'", "''") & "'", False)
+                                ' Without a PID column the key is found by the value text within
+                                ' the focused profile row's property.
+                                PropId = ObjDB.cmdExecuteScalar("SELECT PID FROM PROPERTYVALUE WHERE PROPERTYVALUE='" & OldValue.Replace("'", "''") & "' AND PROPERTYID='" & gvProfile.GetRowCellValue(gvProfile.FocusedRowHandle, "PROPERTYID").ToString.Trim.Replace("'", "''") & "'", False)
                             End If
 
 
