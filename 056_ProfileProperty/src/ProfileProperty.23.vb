@@ -349,7 +349,7 @@ Partial Public Class ProfileProperty
     Public Function Checkstring(ByRef StrValue As String, ByVal Pattern As String) As Boolean
 
         Try
-            If ((InStr(StrValue, "]") > 0 And InStr(Pattern, "]") > 0) Or (InStr(StrValue, "+") And InStr(Pattern, "+"))) Then
+            If ((InStr(StrValue, "]") > 0 And InStr(Pattern, "]") > 0) Or (InStr(StrValue, "+") > 0 And InStr(Pattern, "+") > 0)) Then
                 Return True
             End If
 
@@ -363,7 +363,8 @@ Partial Public Class ProfileProperty
             Pattern = Pattern.Replace("(", "((")
             Pattern = Pattern.Replace("{", "{{")
             Pattern = Pattern.Replace("}", "}}")
-            Pattern = Pattern.Replace("^", "^^")
+            Pattern = Pattern.Replace("^", "\^")
+            Pattern = Pattern.Replace("-", "\-")
             Pattern = Pattern.Replace("+", "")
             Pattern = Pattern.Replace("""", """""")
             ' For example, Pattern "<>|" becomes "([<>|])".
