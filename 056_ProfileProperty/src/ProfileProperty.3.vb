@@ -126,9 +126,9 @@ Partial Public Class ProfileProperty
                 ' For a live profile only ids in the live master list are joined. For any other
                 ' profile every row is joined.
                 If ((blnIsLive_Profile = True) And livepropid.Contains(((gvProfile.GetRowCellValue(i, "PROPERTYID")).ToString))) Or blnIsLive_Profile = False Then
-                    ' The separator is skipped by row index, so ids "12","15","20" give
+                    ' The separator is skipped for the first joined id, so ids "12","15","20" give
                     ' "12♠15♠20".
-                    If i = 0 Then
+                    If propid Is Nothing Then
                         propid = CStr(gvProfile.GetRowCellValue(i, "PROPERTYID"))
                     Else
                         propid = propid & "♠" & gvProfile.GetRowCellValue(i, "PROPERTYID")
@@ -184,7 +184,7 @@ Partial Public Class ProfileProperty
                 ' Upper-casing with Cl_En rather than the current culture keeps the "DATE"
                 ' comparison the same on every machine.
                 If ((blnIsLive_Profile = True) And livepropid.Contains(((gvProfile.GetRowCellValue(i, "PROPERTYID")).ToString)) = True) Or blnIsLive_Profile = False Then 'if live profile then fetches only available master properties of that profile 
-                    If i = 0 Then
+                    If propval Is Nothing Then
                         If gvProfile.GetRowCellValue(i, "DATATYPE").ToString.ToUpper(Cl_En) = "DATE" Then
                             ' A blank date still takes its slot, so values "A", blank date, "B"
                             ' give "A♠♠B" and stay aligned with their ids.
@@ -250,7 +250,7 @@ Partial Public Class ProfileProperty
                 ' profile differs from the selected one. Otherwise the cached lookup sets are
                 ' emptied.
                 If _DynamicFillingMode = FillingMode.Manual Then
-                    If lkpProfile.EditValue.ToString <> drNew_File.Item("PROFILEID").ToString Then
+                    If lkpProfile.EditValue Is Nothing OrElse lkpProfile.EditValue.ToString <> drNew_File.Item("PROFILEID").ToString Then
                         GetLookupData(Path.GetFileName(strfolderpath), False, True)
                     Else
                         dslkp.Tables.Clear()
@@ -275,7 +275,7 @@ Partial Public Class ProfileProperty
                 End If
                 ' If the document's profile is not in the lookup list, a row is added with its
                 ' name read from PROFILE so the lookup can still show it.
-                If CType(lkpProfile.Properties.DataSource, DataTable).Select("PROFILEID='" & drNew_File.Item("PROFILEID").ToString & "'").Count > 0 Then
+                If CType(lkpProfile.Properties.DataSource, DataTable).Select("PROFILEID='" & drNew_File.Item("PROFILEID").ToString.Replace("'", "''") & "'").Count > 0 Then
                     lkpProfile.EditValue = drNew_File.Item("PROFILEID")
                 Else
                     ' A DBNull profile id adds nothing and leaves the selection as it was.
