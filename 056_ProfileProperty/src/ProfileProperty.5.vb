@@ -37,6 +37,7 @@ Partial Public Class ProfileProperty
                 dsFl_Prof.Tables("FILEDETAILS").AcceptChanges()
             End If
             Dim strBLocPath As String = ""
+            Dim strMpdFldrPath As String = strfldrpath
             Dim strpart As String = ""
             Dim hasrights As Boolean
             ' Runs from the last document to the first, so FILEDETAILS rows come out in reverse
@@ -216,13 +217,14 @@ Partial Public Class ProfileProperty
                 Dim strDynLocpath As String = SetMapped_DynamicLocation(strdocid, "", Nothing)
                 If strfolderpath_mpd <> "" Then
                     'added for mapped process location
-                    strfldrpath = strfolderpath_mpd
+                    strMpdFldrPath = strfolderpath_mpd
                     drFDRow("FOLDERPATH") = strfolderpath_mpd
                     drFDRow("FOLDERNAMEPATH") = strBLocPath
                     drFDRow("DYNPATH") = strDynLocpath
                     drFDRow("BLNDYNPATH") = True
                     drFDRow("HASRIGHTS") = hasrights
                 Else
+                    strMpdFldrPath = strfldrpath
 
                     drFDRow("FOLDERNAMEPATH") = ""
                     drFDRow("DYNPATH") = ""
@@ -299,7 +301,7 @@ Partial Public Class ProfileProperty
             StrDesc = RemoveUnreadablechrs(strdes)
 
             strsectionid = strsecid
-            strfolderpath = strfldrpath
+            strfolderpath = strMpdFldrPath
             strfilenamepath = strFlNmPath
             StrWFID = WFID
             StrNotes = docNotes
