@@ -13,11 +13,13 @@ Partial Public Class ProfileProperty
     ''' dtProp. It returns False when dtProp is empty or any step throws.
     ''' </summary>
     Public Function setFiledetailsprofiledata(ByVal docid As String, Optional strflnm As String = "", Optional strfldrpath As String = "", Optional strsecid As String = "", Optional strdes As String = "", Optional strFlNmPath As String = "", Optional iFLOCR As OCRProf = OCRProf.NotdoOCRImport, Optional docNotes As String = "", Optional FlagID As Short = -1, Optional WFID As String = "", Optional strExt As String = "", Optional blnapplytoall As Boolean = False, Optional blndonotupdatefldrname As Boolean = False, Optional blnupdatefldrpath As Boolean = True) As Boolean
+        Dim dtFl_Prof As DataTable = Nothing
+        Dim dtFILEDETAILS As DataTable = Nothing
         Try
             ' Nothing in the dataset is touched when the profile has no properties.
             If dtProp.Rows.Count = 0 Then Return False
             Dim strprfid As String = ""
-            Dim dtFl_Prof As DataTable = dsFl_Prof.Tables("PROPERTIES").Copy()
+            dtFl_Prof = dsFl_Prof.Tables("PROPERTIES").Copy()
             Dim strflrfoldpath As String = ""
             Dim queryprop = From n In dsFl_Prof.Tables("PROPERTIES") Select prfid = n Where prfid.Field(Of String)("PROFILEID") <> "" AndAlso prfid.Field(Of String)("DOCID") = docid
 
@@ -161,7 +163,7 @@ Partial Public Class ProfileProperty
                 End If
             Next
 
-            Dim dtFILEDETAILS As DataTable = dsFl_Prof.Tables("FILEDETAILS").Copy()
+            dtFILEDETAILS = dsFl_Prof.Tables("FILEDETAILS").Copy()
 
 
             Dim strqueryFD = From n In dsFl_Prof.Tables("FILEDETAILS") Select prfid = n Where prfid.Field(Of String)("PROFILEID") <> "" AndAlso prfid.Field(Of String)("DOCID") = docid
@@ -311,9 +313,11 @@ Partial Public Class ProfileProperty
             strsectionid = strsecid
             strfolderpath = strfldrpath
             ' The folder name path comes from GetPath only when no mapped location supplied one.
-            ' The part after ">" is kept, so a failed GetPath ("FALSE>FALSE") stores "FALSE".
+            ' The part after ">" is kept; a failed GetPath ("FALSE>FALSE") makes the call return False.
             If strfolderpath <> "" And strflrfoldpath = "" Then
-                strfoldernamepath = GetPath(Path.GetFileName(strfldrpath), "N").Split(">")(1)
+                Dim strGetPath As String = GetPath(Path.GetFileName(strfldrpath), "N")
+                If strGetPath = "FALSE>FALSE" Then Throw New Exception("Folder name path could not be read for " & strfldrpath)
+                strfoldernamepath = strGetPath.Split(">")(1)
                 rwFLDdetail!FOLDERNAMEPATH = strfoldernamepath
             Else
                 strfoldernamepath = strflrfoldpath
@@ -326,6 +330,14 @@ Partial Public Class ProfileProperty
             setFiledetailsprofiledata = True
         Catch ex As Exception
             WriteLog(ex.ToString)
+            If dtFl_Prof IsNot Nothing Then
+                dsFl_Prof.Tables("PROPERTIES").Clear()
+                dsFl_Prof.Tables("PROPERTIES").Merge(dtFl_Prof)
+            End If
+            If dtFILEDETAILS IsNot Nothing Then
+                dsFl_Prof.Tables("FILEDETAILS").Clear()
+                dsFl_Prof.Tables("FILEDETAILS").Merge(dtFILEDETAILS)
+            End If
             If GalbeRio.ModMain.show_error Then MsgBox(ex.ToString)
             setFiledetailsprofiledata = False
         End Try
