@@ -91,7 +91,7 @@ Partial Public Class ProfileProperty
     ''' <summary>
     ''' Builds one audit line per difference, joined with vbNewLine. Auditlog_entry1 always gets the
     ''' value from dtorg_profileproperty before the value from dtProp. Any exception returns
-    ''' Nothing, which VB compares as equal to "".
+    ''' the lines built up to that point.
     ''' </summary>
     Public Function SetAuditTrail() As String
         Dim dt As DataTable = New DataTable
@@ -144,7 +144,7 @@ Partial Public Class ProfileProperty
                     If datarow.Count > 0 AndAlso datarow(0).Item("PROPERTYVALUE").ToString.ToUpper(Cl_En) <> row.Item("PROPERTYVALUE").ToString.ToUpper(Cl_En) Then
 
                         ' The name is looked up in dtProp by the copy's PROPERTYID. If dtProp
-                        ' lacks that property, the index throws and the whole trail is lost.
+                        ' lacks that property, the index throws and the trail stops there.
                         Dim propname As String = dtProp.Select("PROPERTYID='" + datarow(0).Item("PROPERTYID").ToString + "'")(0).Item("PROPERTYNAME").ToString
                         Dim propvalue As String = ""
                         Select Case row.Item("DATATYPE").ToString.ToUpper(Cl_En)
@@ -383,6 +383,7 @@ Partial Public Class ProfileProperty
             If show_error Then
                 MsgBox(ex.ToString)
             End If
+            Return auditStr
         End Try
     End Function
 
