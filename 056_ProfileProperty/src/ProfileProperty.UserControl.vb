@@ -217,13 +217,14 @@ Partial Public Class ProfileProperty
                                 dslkpstatic_Ext = ObjDB.storeProcedureDataset("GETVALUES", htInputLKP, htValueLKP, PID, Nothing, Nothing, Nothing)
                             End If
 
-                            ' External lists use column 0 for both display and value. The row
-                            ' appended here has a null value and is added each time the editor is
-                            ' built for a cached table.
+                            ' External lists use column 0 for both display and value. A row
+                            ' with a null value is appended unless the last row is already blank.
                             If dslkpstatic_Ext.Tables(PID).Rows.Count > 0 Then
-                                Dim drNEW As DataRow = dslkpstatic_Ext.Tables(PID).NewRow()
-                                drNEW(0) = DBNull.Value
-                                dslkpstatic_Ext.Tables(PID).Rows.Add(drNEW)
+                                If Not dslkpstatic_Ext.Tables(PID).Rows(dslkpstatic_Ext.Tables(PID).Rows.Count - 1)(0).ToString() = "" Then
+                                    Dim drNEW As DataRow = dslkpstatic_Ext.Tables(PID).NewRow()
+                                    drNEW(0) = DBNull.Value
+                                    dslkpstatic_Ext.Tables(PID).Rows.Add(drNEW)
+                                End If
                                 With replkpedit_Ext
                                     .DataSource = dslkpstatic_Ext.Tables(PID)
                                     .PopulateViewColumns()
@@ -599,7 +600,7 @@ Partial Public Class ProfileProperty
                         Dim isLeadprop As Boolean = False
                         For Each drprop As DataRow In dtExt_prop.Rows
                             Dim getStr As String = CStr(drprop("PROPERTYIDS"))
-                            If getStr.Contains(PID) = True Then
+                            If getStr.Split(","c).Contains(PID) Then
                                 isLeadprop = True
                                 If gv.GetRowCellValue(e.RowHandle, gv.Columns("DATATYPE")).ToString().ToUpper(Cl_En) = "USERGROUP" Then
                                     ' Each lead property gets a new lookup with a Closed handler.
@@ -773,7 +774,7 @@ Partial Public Class ProfileProperty
                                             ' last column whose name differs from LOOKUP, compared
                                             ' case-insensitively. For example, result columns
                                             ' NAME, CODE with LOOKUP "name" give valumem "CODE",
-                                            ' and CODE is then used for both display and value.
+                                            ' NAME is then displayed and CODE is the value.
                                             ' With LOOKUP empty, column 0 is used for both.
                                             Dim displaymem As String = CStr(drprop("LOOKUP").ToString())
                                             Dim valumem As String = ""
@@ -881,7 +882,6 @@ Partial Public Class ProfileProperty
                                                                 dtStorDepProc = ObjDB.storeProcedureDataTable("GETVALUES", htInputLKP, htValueLKP, Nothing)
                                                                 dtStorDepProc.TableName = aryProIDs(0)
                                                                 Dim drdd() As DataRow = dtProp.Select("PROPERTYID='" & aryProIDs(0) & "'")
-                                                                Dim picidchk As String = drdd(0)("DATATYPE")
 
                                                                 If dslkp.Tables.Contains(aryProIDs(0)) Then
                                                                     dslkp.Tables.Remove(aryProIDs(0))
@@ -890,6 +890,7 @@ Partial Public Class ProfileProperty
                                                                 dslkp.Tables.Add(dtStorDepProc)
                                                                 dslkp.AcceptChanges()
                                                                 If drdd.Count > 0 Then
+                                                                    Dim picidchk As String = drdd(0)("DATATYPE")
                                                                     ' ConvertISODate returning Date.MinValue is treated
                                                                     ' as "not a date", and the cell becomes DBNull. Any
                                                                     ' other result is stored as a short date string in
@@ -1356,8 +1357,11 @@ Partial Public Class ProfileProperty
                                     e.RepositoryItem = replkpedit_static
                                     Dim gvLookup = New GridView()
                                     gvLookup = CType(replkpedit_static, RepositoryItemGridLookUpEdit).View
+                                    RemoveHandler gvLookup.MouseMove, New MouseEventHandler(AddressOf GVLOOKUP_MouseMove)
                                     AddHandler gvLookup.MouseMove, New MouseEventHandler(AddressOf GVLOOKUP_MouseMove)
+                                    RemoveHandler gvLookup.CustomDrawCell, New RowCellCustomDrawEventHandler(AddressOf GVLOOKUP_CustomDrawCell)
                                     AddHandler gvLookup.CustomDrawCell, New RowCellCustomDrawEventHandler(AddressOf GVLOOKUP_CustomDrawCell)
+                                    RemoveHandler gvLookup.MouseUp, New MouseEventHandler(AddressOf gvlookup_MouseUp)
                                     AddHandler gvLookup.MouseUp, New MouseEventHandler(AddressOf gvlookup_MouseUp)
                                 End If
 
@@ -1684,12 +1688,13 @@ Partial Public Class ProfileProperty
                             dslkpstatic_Ext = ObjDB.storeProcedureDataset("GETVALUES", htInputLKP, htValueLKP, PID, Nothing, Nothing, Nothing)
                         End If
                         ' Column 0 is both display and value. An entry with an empty string is
-                        ' appended on every call that builds this editor, because the cached table
-                        ' is kept between calls.
+                        ' appended unless the last row of the cached table is already blank.
                         If dslkpstatic_Ext.Tables(PID).Rows.Count > 0 Then
-                            Dim nullrw As DataRow = dslkpstatic_Ext.Tables(PID).NewRow()
-                            nullrw(0) = ""
-                            dslkpstatic_Ext.Tables(PID).Rows.Add(nullrw)
+                            If Not dslkpstatic_Ext.Tables(PID).Rows(dslkpstatic_Ext.Tables(PID).Rows.Count - 1)(0).ToString() = "" Then
+                                Dim nullrw As DataRow = dslkpstatic_Ext.Tables(PID).NewRow()
+                                nullrw(0) = ""
+                                dslkpstatic_Ext.Tables(PID).Rows.Add(nullrw)
+                            End If
                             With replkpedit_Ext
                                 .DataSource = dslkpstatic_Ext.Tables(PID)
                                 .PopulateViewColumns()
