@@ -51,7 +51,7 @@ Partial Class frmAddStaticValue
         'btnCancel
         '
         Me.btnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.btnCancel.Location = New System.Drawing.Point(130, 85)
+        Me.btnCancel.Location = New System.Drawing.Point(130, 50)
         Me.btnCancel.Name = "btnCancel"
         Me.btnCancel.Size = New System.Drawing.Size(60, 21)
         Me.btnCancel.TabIndex = 3
