@@ -64,6 +64,7 @@ Public Class frmAddStaticValue
             ' Commits the removals so the bound grid sees no pending row states.
             _dtProp.AcceptChanges()
         End If
+        If _dtProp IsNot Nothing Then
         With Me.glkpStatic
             .Properties.DataSource = _dtProp
             .Properties.PopulateViewColumns()
@@ -92,6 +93,7 @@ Public Class frmAddStaticValue
                 .Properties.View.Columns(1).Visible = False
             End If
         End With
+        End If
     End Sub
     Private Sub glkpStatic_ProcessNewValue(sender As Object, e As ProcessNewValueEventArgs) Handles glkpStatic.ProcessNewValue
         Try
@@ -138,7 +140,7 @@ Public Class frmAddStaticValue
                 e.Handled = True
             End If
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
