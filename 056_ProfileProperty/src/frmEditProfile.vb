@@ -69,7 +69,7 @@ Public Class frmEditProfile
             End If
 
         Catch ex As Exception
-            WriteLog("Error in loading profile property")
+            WriteLog("Error in loading profile property: " & ex.ToString)
         End Try
     End Sub
 
