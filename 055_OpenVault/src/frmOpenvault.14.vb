@@ -294,7 +294,9 @@ Partial Public Class frmOpenvault
         Dim sqlValueDirection As New ArrayList
         Dim xSqlDbTypeParamType As New ArrayList
         Dim xSizeParamType As New ArrayList
+        If blnSearchBusy Then Exit Sub
         Try
+            blnSearchBusy = True
 
             ' Nodes whose tag starts with "MW" are never searched. This also skips the
             ' lkupFileType_EditValueChanged call at the end.
@@ -307,8 +309,8 @@ Partial Public Class frmOpenvault
                 ' colour. Matching text in another colour still counts as real input.
                 If mruSrchFldr.Text.Trim <> "" And (mruSrchFldr.Text <> My.Resources.Openvault_Search Or mruSrchFldr.ForeColor <> Color.LightGray) Then
 
-                    If Checkstring(mruSrchFldr.Text.Trim, "/\:?|<>""") = True Then
-                        DevExpress.XtraEditors.XtraMessageBox.Show(Me, modOpenvault.Message("A140") & "' / \ : ? | < > """, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    If Checkstring(mruSrchFldr.Text.Trim, "/\:|<>""") = True Then
+                        DevExpress.XtraEditors.XtraMessageBox.Show(Me, modOpenvault.Message("A140") & "' / \ : | < > """, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Exit Sub
 
                     Else
@@ -324,8 +326,8 @@ Partial Public Class frmOpenvault
                     Else
                         strSText = "%" & mruSrchFldr.Text.Trim & "%"
                     End If
-                    strSText = Replace(strSText, "?", "_")
                     ReplaceSpecialSQLCharacters(strSText)
+                    strSText = Replace(strSText, "?", "_")
                     If IntCallFrom = OpenVaultCallFrom.Client Then
                         Update_DtFolderSearch(mruSrchFldr)
                     End If
@@ -339,9 +341,7 @@ Partial Public Class frmOpenvault
                     End If
 
 
-                    ' The pattern is wrapped in % again, so "%report%" is sent as "%%report%%".
-                    ' The size of strSText.Length + 2 covers the two added characters.
-                    sqlParameter.Add("SRCHQUERY") : sqlValue.Add("%" & strSText & "%") : sqlParamType.Add(1) : xSqlDbTypeParamType.Add(SqlDbType.NVarChar) : xSizeParamType.Add(strSText.Length + 2)
+                    sqlParameter.Add("SRCHQUERY") : sqlValue.Add(strSText) : sqlParamType.Add(1) : xSqlDbTypeParamType.Add(SqlDbType.NVarChar) : xSizeParamType.Add(strSText.Length + 2)
                     sqlParameter.Add("LOOKINFOR") : sqlValue.Add(IIf(LookinFor = modOpenvault.LookInFor.EVERYWHERE, 0, 1)) : sqlParamType.Add(1) : xSqlDbTypeParamType.Add(SqlDbType.SmallInt) : xSizeParamType.Add(10)
                     sqlParameter.Add("SEARCHFILEFOLDER")
                     ' Value sent for SEARCHFILEFOLDER: ALL gives 0 for a new file and 2 otherwise.
@@ -481,6 +481,8 @@ Partial Public Class frmOpenvault
             If show_error Then
                 MessageBox.Show(ex.ToString)
             End If
+        Finally
+            blnSearchBusy = False
         End Try
     End Sub
     ''' <summary>
