@@ -272,7 +272,7 @@ Partial Public Class frmOpenvault
                         ' "B".
                         Namepath = System.IO.Path.GetFileName(strfolid)
                     Else
-                        Namepath = strfolid.Split("\"c).Last()
+                        Namepath = strfolid.TrimEnd("\"c).Split("\"c).Last()
                     End If
                     ' Doubling single quotes keeps the name inside the SQL string literal, so a'b
                     ' is sent as 'a''b'. The path returned by NAMEPATH is prefixed with
