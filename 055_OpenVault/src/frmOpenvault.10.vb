@@ -367,7 +367,7 @@ MoveUpFolder:
                     If Not strfolid.EndsWith("\") Then
                         strFullname = Path.GetFileName(strfolid)
                     Else
-                        strFullname = strfolid.Split("\").Last
+                        strFullname = strfolid.TrimEnd("\"c).Split("\").Last
                     End If
                     ' The workspace path is the main node name followed by the path the
                     ' DBO.NAMEPATH function returns for the folder name; quotes are doubled for
