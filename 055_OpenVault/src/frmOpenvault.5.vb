@@ -90,7 +90,7 @@ Partial Public Class frmOpenvault : Inherits DevExpress.XtraEditors.XtraForm
             icn = New Icon(s)
             imgMainList.Images.Add(icn)
             glyphimgcol.Images.Add(icn.ToBitmap)
-            iconCombo.Items.AddRange(New ImageComboBoxItem() {New ImageComboBoxItem("", i + 1, i + 1)})
+            iconCombo.Items.AddRange(New ImageComboBoxItem() {New ImageComboBoxItem("", i, i)})
             IconArrayMain.Add("DVRTN")
             arrParam = New ArrayList : arrValue = New ArrayList
             arrParam.Clear() : arrValue.Clear()
