@@ -355,7 +355,7 @@ Partial Public Class frmOpenvault
                                         If vwSelectedView.GetRowCellValue(e.RowHandle, vwSelectedView.Columns("PROPERTYVALUE")) IsNot DBNull.Value Then
                                             If vwSelectedView.GetRowCellValue(e.RowHandle, vwSelectedView.Columns("PROPERTYVALUE")).ToString.Trim <> String.Empty Then
                                                 Dim cellValue As String = dslkp.Tables(pid).Columns(0).ColumnName
-                                                Dim dr = (From n In dslkp.Tables(pid) Where CStr(n.Item(cellValue)) = CStr(vwSelectedView.GetRowCellValue(e.RowHandle, vwSelectedView.Columns("PROPERTYVALUE"))).Trim
+                                                Dim dr = (From n In dslkp.Tables(pid) Where n.Item(cellValue).ToString = CStr(vwSelectedView.GetRowCellValue(e.RowHandle, vwSelectedView.Columns("PROPERTYVALUE"))).Trim
                                                           Select n)
                                                 If dr.Count = 0 Then
                                                     Dim vnewdrow = dslkp.Tables(pid).NewRow()
@@ -728,7 +728,7 @@ Partial Public Class frmOpenvault
                                                 If vwSelectedView.GetRowCellValue(e.RowHandle, vwSelectedView.Columns("PROPERTYVALUE")) IsNot DBNull.Value Then
                                                     If vwSelectedView.GetRowCellValue(e.RowHandle, vwSelectedView.Columns("PROPERTYVALUE")).ToString.Trim <> String.Empty Then
                                                         Dim cellValue As String = dslkp.Tables(pid).Columns(proind).ColumnName
-                                                        Dim dr = (From n In dslkp.Tables(pid) Where CStr(n.Item(cellValue)) = CStr(vwSelectedView.GetRowCellValue(e.RowHandle, vwSelectedView.Columns("PROPERTYVALUE"))).Trim
+                                                        Dim dr = (From n In dslkp.Tables(pid) Where n.Item(cellValue).ToString = CStr(vwSelectedView.GetRowCellValue(e.RowHandle, vwSelectedView.Columns("PROPERTYVALUE"))).Trim
                                                                   Select n)
                                                         If dr.Count = 0 Then
                                                             Dim vnewdrow = dslkp.Tables(pid).NewRow()
