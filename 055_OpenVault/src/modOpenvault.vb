@@ -151,7 +151,7 @@ Module modOpenvault
         Try
             ' "]" and "+" are stripped from the character class below, so only this early check
             ' can react to them.
-            If (InStr(StrValue, "]") And InStr(Pattern, "]")) Or (InStr(StrValue, "+") And InStr(Pattern, "+")) Then Return True
+            If (InStr(StrValue, "]") > 0 And InStr(Pattern, "]") > 0) Or (InStr(StrValue, "+") > 0 And InStr(Pattern, "+") > 0) Then Return True
             Pattern = Pattern.Replace("]", "")
             ' The backslash is doubled so it stays a literal inside the character class.
             Pattern = Pattern.Replace("\", "\\")
@@ -159,7 +159,7 @@ Module modOpenvault
             Pattern = Pattern.Replace("(", "((")
             Pattern = Pattern.Replace("{", "{{")
             Pattern = Pattern.Replace("}", "}}")
-            Pattern = Pattern.Replace("^", "^^")
+            Pattern = Pattern.Replace("^", "\^")
             Pattern = Pattern.Replace("+", "")
             Pattern = Pattern.Replace("""", """""")
             ' The pattern becomes one character class, and True means StrValue holds at least one
