@@ -297,6 +297,23 @@ Public Class OpenVaultTests
         f.Dispose()
     End Sub
 
+    ' Text typed in the search box and Enter pressed, as the user searches.
+    Private Shared Sub SearchByEnter(ByVal f As frmOpenvault, ByVal text As String)
+        Dim box As DevExpress.XtraEditors.MRUEdit = Find(Of DevExpress.XtraEditors.MRUEdit)(f, "mruSrchFldr")
+        box.Text = text
+        GetType(frmOpenvault).GetMethod("MruEdit1_KeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {box, New KeyPressEventArgs(ControlChars.Cr)})
+    End Sub
+
+    ' "a*" finds the names that begin with "a", not every name holding an "a".
+    <Fact>
+    Public Sub QuickSearchWithATrailingStarFindsTheNamesThatBeginSo()
+        Dim f As frmOpenvault = Open("ONLYFILES")
+        Nav(f, "DV")
+        SearchByEnter(f, "a*")
+        Assert.Equal({"april.pdf"}, Items(f))
+        f.Dispose()
+    End Sub
+
     ' A shortcut to a folder since deleted is left out; the shortcuts after it are still shown.
     <Fact>
     Public Sub ShowsTheShortcutsAfterADeletedFolder()
