@@ -314,6 +314,32 @@ Public Class OpenVaultTests
         f.Dispose()
     End Sub
 
+    ' Bob, in the empty folder Archive, sets the search options to the current folder and searches for "march":
+    ' Invoices' march.pdf is not in Archive.
+    <Fact>
+    Public Sub QuickSearchInTheCurrentFolderKeepsToIt()
+        SqlServerFixture.Scalar("INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME,FOLDERHEADER,OWNERID,SECURITYID,ICONID,FOLDERMODIFIEDDATE) VALUES ('FD00000004','Archive','FD00000001','UR0001','SE00000001',1,GETDATE())")
+        Try
+            Dim f As frmOpenvault = Open("ONLYFILES")
+            Nav(f, "DV")
+            Pick(f, "Cabinet", True)
+            Pick(f, "Archive", True)
+            Using b As New Boxes
+                b.On(Of frmSearchOption)(Sub(o)
+                                             Boxes.Find(Of DevExpress.XtraEditors.RadioGroup)(o, "rdgSearchIn").SelectedIndex = 1
+                                             Boxes.Find(Of Button)(o, "btnSave").PerformClick()
+                                         End Sub)
+                Find(Of Button)(f, "btnSearchOption").PerformClick()
+            End Using
+            SearchByEnter(f, "march")
+            Assert.Empty(Items(f))
+            f.Dispose()
+        Finally
+            SqlServerFixture.Scalar("DELETE FROM FOLDERSTRUCTURE WHERE FOLDERID='FD00000004'")
+            SqlServerFixture.Scalar("DELETE FROM USER_SETTINGS WHERE USERID='UR0002' AND TAGCODE IN ('SEARCH_IN','SEARCH_IN_FILE_OR_FOLDER')")
+        End Try
+    End Sub
+
     ' A shortcut to a folder since deleted is left out; the shortcuts after it are still shown.
     <Fact>
     Public Sub ShowsTheShortcutsAfterADeletedFolder()
