@@ -50,6 +50,21 @@ Public Class FavouritesTests
         End Try
     End Sub
 
+    ' Bob's saved full-text search "March files" marked as a favourite gets its button on the bar.
+    <Fact>
+    Public Sub AFavouriteFullTextSearchGetsItsButton()
+        SqlServerFixture.Scalar("INSERT INTO MYWORKSPACEDOCS (USERID,FFID,FFNAME,EVENTCODE,EVENTDATE,ORDERNO) VALUES ('UR0002','SS0002','March files',1,GETDATE(),2)")
+        Try
+            Dim f As New frmOpenvault("UR0002", "ONLYFILES", "", False, "*.*", "DV", False, frmOpenvault.OpenVaultCallFrom.Client)
+            f.Show()
+            Application.DoEvents()
+            Assert.Contains("March files", Favourites(f))
+            f.Dispose()
+        Finally
+            SqlServerFixture.Scalar("DELETE FROM MYWORKSPACEDOCS WHERE FFID='SS0002'")
+        End Try
+    End Sub
+
     ' Bob's favourite folder Invoices clicked on the bar (the dialog opened at the root) opens: its documents are listed
     ' and the path names it.
     <Fact>
