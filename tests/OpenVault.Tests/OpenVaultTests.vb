@@ -314,6 +314,21 @@ Public Class OpenVaultTests
         f.Dispose()
     End Sub
 
+    ' "?" stands for one character: "ma?ch*" by the search button finds march.pdf.
+    <Fact>
+    Public Sub SearchButtonTakesTheOneCharacterWildcard()
+        Dim f As frmOpenvault = Open("ONLYFILES")
+        Nav(f, "DV")
+        Dim box As DevExpress.XtraEditors.MRUEdit = Find(Of DevExpress.XtraEditors.MRUEdit)(f, "mruSrchFldr")
+        box.Text = "ma?ch*"
+        Using b As New Boxes
+            GetType(frmOpenvault).GetMethod("mruSrchFldr_ButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {box, New DevExpress.XtraEditors.Controls.ButtonPressedEventArgs(box.Properties.Buttons(0))})
+            Assert.Empty(b.Texts)
+        End Using
+        Assert.Equal({"march.pdf"}, Items(f))
+        f.Dispose()
+    End Sub
+
     ' Bob, in the empty folder Archive, sets the search options to the current folder and searches for "march":
     ' Invoices' march.pdf is not in Archive.
     <Fact>
