@@ -245,6 +245,32 @@ Public Class OpenVaultTests
         f.Dispose()
     End Sub
 
+    ' The text index "Description" of the profile "Contract" lists the documents' descriptions, some of them empty;
+    ' with "March" already in the cell, its editor opens with that list.
+    <Fact>
+    Public Sub IndexListWithEmptyValuesOpensForAFilledCell()
+        For Each sql As String In {"INSERT INTO PROPERTIES (PROPERTYID,PROPERTYNAME,DATATYPE) VALUES ('PP0003','Description','TEXT')",
+                                   "INSERT INTO PROFILEPROPERTIES (PROFILEID,PROPERTYID,SEQUENCE) VALUES ('PR0002','PP0003',2)",
+                                   "INSERT INTO EXT_PROFILE_DETAIL (ID,PROFILEID,PROPERTYIDS,DEPENDENTON,QUERY) VALUES (2,'PR0002','PP0003','','SELECT FILEDESC FROM CONTAINER')"}
+            SqlServerFixture.Scalar(sql)
+        Next
+        Try
+            Dim f As frmOpenvault = Open("ONLYFILES")
+            Nav(f, "SEARCH")
+            Find(Of DevExpress.XtraEditors.LookUpEdit)(f, "lkpProfile").EditValue = "PR0002"
+            CType(Grid(f, "gdProfile").DataSource, DataTable).Select("PROPERTYID='PP0003'")(0)("PROPERTYVALUE") = "March"
+            Dim lookup As DevExpress.XtraEditors.GridLookUpEdit = CType(IndexEditor(f, "PR0002", "PP0003"), DevExpress.XtraEditors.GridLookUpEdit)
+            Dim list As DataTable = CType(lookup.Properties.DataSource, DataTable)
+            Assert.NotNull(list)
+            Assert.Contains("March", list.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString))
+            f.Dispose()
+        Finally
+            SqlServerFixture.Scalar("DELETE FROM EXT_PROFILE_DETAIL WHERE ID=2")
+            SqlServerFixture.Scalar("DELETE FROM PROFILEPROPERTIES WHERE PROPERTYID='PP0003'")
+            SqlServerFixture.Scalar("DELETE FROM PROPERTIES WHERE PROPERTYID='PP0003'")
+        End Try
+    End Sub
+
     ' A search saved as the web client saves it (ADDSAVESEARCH, criteria not shown), run by a double-click in Saved Search.
     <Fact>
     Public Sub RunsASavedSearchOnDoubleClick()
