@@ -188,9 +188,11 @@ Public Class frmInsertProperties_ADV
                     If dslkpstatic_Ext.Tables(PropId).Rows.Count > 0 Then
                         Dim dr As DataRow
 
-                        dr = dslkpstatic_Ext.Tables(PropId).NewRow
-                        dr(0) = ""
-                        dslkpstatic_Ext.Tables(PropId).Rows.Add(dr)
+                        If Not dslkpstatic_Ext.Tables(PropId).Rows(dslkpstatic_Ext.Tables(PropId).Rows.Count - 1)(0).ToString = "" Then
+                            dr = dslkpstatic_Ext.Tables(PropId).NewRow
+                            dr(0) = ""
+                            dslkpstatic_Ext.Tables(PropId).Rows.Add(dr)
+                        End If
 
                         replkpedit_Ext.DataSource = dslkpstatic_Ext.Tables(PropId)
                         ' Columns are built from whatever schema the external query returns, since
