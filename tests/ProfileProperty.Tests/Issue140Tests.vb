@@ -1,6 +1,6 @@
 Imports PP = ProfileProperty.ProfileProperty
 
-' Issue 140: the index grid's list of an external index.
+' Issue 140: the index grid's list of an external index, and the dialog that adds a value to a static list.
 <Collection("db")>
 Public Class Issue140Tests
     Public Sub New(fx As SqlServerFixture)
@@ -40,5 +40,17 @@ Public Class Issue140Tests
         Finally
             f.Dispose()
         End Try
+    End Sub
+
+    ' The Add dialog's Cancel button lies inside the dialog, beside Save.
+    <Fact>
+    Public Sub TheAddValueDialogShowsItsCancelButton()
+        Dim dt As New DataTable
+        dt.Columns.Add("PID") : dt.Columns.Add("P2") : dt.Columns.Add("P1")
+        Using d As New Global.ProfileProperty.frmAddStaticValue(Global.ProfileProperty.frmAddStaticValue.Mode.ADD, "", "", dt)
+            d.Show()
+            Application.DoEvents()
+            Assert.True(d.ClientRectangle.Contains(Boxes.Find(Of Control)(d, "btnCancel").Bounds))
+        End Using
     End Sub
 End Class
