@@ -13,23 +13,56 @@ Public Class Issue140DependentIndexTests
             "INSERT INTO EXT_PROFILE_DETAIL (ID, PROFILEID, PROPERTYIDS, DEPENDENTON, QUERY) VALUES (1421, 'PF0142', 'PR0142', '', 'SELECT ''France'' AS COUNTRY') " &
             "INSERT INTO EXT_PROFILE_DETAIL (ID, PROFILEID, PROPERTYIDS, DEPENDENTON, QUERY) VALUES (1422, 'PF0142', 'PR0143', 'PR0142', 'SELECT ''Paris'' AS CAPITAL WHERE ''{PR0142}'' = ''France''') " &
             "INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, OWNERID, SECURITYID, PROFID) VALUES ('FL00000142', 'letter.pdf', 'FD00000001', 'UR0002', 'SE00000001', 'PF0142') " &
-            "INSERT INTO FILEPROPERTIES (FILEID, PROPERTYID, PROPERTYVALUE) VALUES ('FL00000142', 'PR0142', 'France') END")
+            "INSERT INTO FILEPROPERTIES (FILEID, PROPERTYID, PROPERTYVALUE) VALUES ('FL00000142', 'PR0142', 'France') " &
+            "INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, OWNERID, SECURITYID, PROFID) VALUES ('FL00000143', 'may.pdf', 'FD00000001', 'UR0002', 'SE00000001', 'PF0002') " &
+            "INSERT INTO FILEPROPERTIES (FILEID, PROPERTYID, PROPERTYVALUE) VALUES ('FL00000143', 'PR0001', 'INV-0143') " &
+            "INSERT INTO FILEPROPERTIES (FILEID, PROPERTYID, PROPERTYVALUE) VALUES ('FL00000143', 'PR0002', 'Acme') " &
+            "INSERT INTO FILEPROPERTIES (FILEID, PROPERTYID, PROPERTYVALUE) VALUES ('FL00000143', 'PR0002', 'Beta') END")
     End Sub
 
-    ' A file of the live profile with Country France opens with its Capital filled in from the lookup.
-    <Fact>
-    Public Sub ALiveProfileFillsADependentIndex()
+    Private Shared Function Open(ByVal fileId As String) As PP
         Dim f As New Form
         Dim p As New PP With {.Dock = DockStyle.Fill}
         f.Controls.Add(p)
         f.Show()
+        p.clear_lkpProfile("UR0002", SqlServerFixture.ConnectionString)
+        p.GetLookupData(fileId, True)
+        p.AllowEdit = True
+        Application.DoEvents()
+        Return p
+    End Function
+
+    Private Shared Function Values(ByVal p As PP) As String()
+        Return Enumerable.Range(0, p.gvProfile.RowCount).Select(Function(i) p.gvProfile.GetRowCellValue(i, "PROPERTYVALUE").ToString).ToArray
+    End Function
+
+    ' A file of the live profile with Country France opens with its Capital filled in from the lookup.
+    <Fact>
+    Public Sub ALiveProfileFillsADependentIndex()
+        Dim p As PP = Open("FL00000142")
         Try
-            p.clear_lkpProfile("UR0002", SqlServerFixture.ConnectionString)
-            p.GetLookupData("FL00000142", True)
-            Application.DoEvents()
-            Assert.Equal({"France", "Paris"}, Enumerable.Range(0, p.gvProfile.RowCount).Select(Function(i) p.gvProfile.GetRowCellValue(i, "PROPERTYVALUE").ToString).ToArray)
+            Assert.Equal({"France", "Paris"}, Values(p))
         Finally
-            f.Dispose()
+            p.FindForm().Dispose()
+        End Try
+    End Sub
+
+    ' A file kept with two Customers: the cross on the second one takes it away.
+    <Fact>
+    Public Sub TheCrossRemovesASecondStoredValue()
+        Dim p As PP = Open("FL00000143")
+        Try
+            Assert.Equal({"INV-0143", "Acme", "Beta"}, Values(p))
+            Dim d As DataGridView = p.gdProfile.Controls.OfType(Of DataGridView)().First
+            Dim r As System.Drawing.Rectangle = d.GetCellDisplayRectangle(d.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.DataPropertyName = "MINUS").Index, 2, False)
+            Dim m As New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
+            For Each ev As String In {"OnMouseDown", "OnMouseClick", "OnMouseUp"}
+                GetType(Control).GetMethod(ev, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(d, {m})
+            Next
+            Application.DoEvents()
+            Assert.Equal({"INV-0143", "Acme"}, Values(p))
+        Finally
+            p.FindForm().Dispose()
         End Try
     End Sub
 End Class
