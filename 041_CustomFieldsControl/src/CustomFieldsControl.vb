@@ -642,6 +642,7 @@ Public Class CustomFieldsControl
             If e.Value.ToString() <> "" Then
                 If e.Value.ToString.Length > 255 Then
                     gvCustomFields.SetRowCellValue(e.RowHandle, e.Column, e.Value.ToString.Substring(0, 255))
+                    Exit Sub
                 End If
             End If
 
