@@ -45,8 +45,12 @@ Partial Public Class frmServer
 
     ''' <summary>The theme in use is shown bold in the themes list.</summary>
     Private Sub gvThemes_CustomDrawCell(sender As Object, e As DevExpress.XtraGrid.Views.Base.RowCellCustomDrawEventArgs) Handles gvThemes.CustomDrawCell
-        If CStr(gvThemes.GetRowCellValue(e.RowHandle, "ActualSkinName")) = DevExpress.LookAndFeel.UserLookAndFeel.Default.SkinName Then e.Appearance.Font = New Font(e.Appearance.Font, FontStyle.Bold)
+        If CStr(gvThemes.GetRowCellValue(e.RowHandle, "ActualSkinName")) = DevExpress.LookAndFeel.UserLookAndFeel.Default.SkinName Then
+            If themeBoldFont Is Nothing Then themeBoldFont = New Font(e.Appearance.Font, FontStyle.Bold)
+            e.Appearance.Font = themeBoldFont
+        End If
     End Sub
+    Private themeBoldFont As Font
 
     ''' <summary>The report export goes by a chosen profile: Export to is offered once one is chosen.</summary>
     Private Sub cmbProfile_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbProfile.SelectedIndexChanged
