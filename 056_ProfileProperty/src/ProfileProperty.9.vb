@@ -333,7 +333,7 @@ Partial Public Class ProfileProperty
 
                     Next
                 End If
-                If strCaseContentFolderName <> strFolderPathRes Then
+                If strCaseContentFolderName <> strFolderPathRes And strCaseContentFolderName <> Path.GetFileName(strFlFldrId) Then
                     For i As Integer = 0 To dsFile.Tables("CONTAINER").Rows.Count - 1
                         arrParam1 = New ArrayList
                         arrValue1 = New ArrayList
