@@ -101,6 +101,19 @@ Public Class ProfilePropertyTests
         Assert.Equal({"INV-0002", ""}, copied.Select(Function(r) r("PROPERTYVALUE").ToString).ToArray)
     End Sub
 
+    ' The import dialog (009) shows a document's kept indexes again when it is clicked, also while no profile is picked.
+    <Fact>
+    Public Sub ShowsTheKeptIndexesOfADocumentWhileNoProfileIsPicked()
+        Dim p As PP = Open("FL00000002")
+        p.createDSFl_prof()
+        p.setFiledetailsprofiledata("/tmp/a.pdf", "a.pdf")
+        p.DynamicFillingMode = PP.FillingMode.Manual
+        p.lkpProfile.EditValue = Nothing
+        Assert.True(p.getFileDetailsprofiledata("/tmp/a.pdf"))
+        Assert.Equal("PF0002", p.lkpProfile.EditValue)
+        Assert.Equal({"INV-0002", ""}, Values(p))
+    End Sub
+
     ' A file renamed by its index values is marked accessed, so the Recent Files list (My Workspace) shows it.
     <Fact>
     Public Sub MarksARenamedFileAsRecentlyAccessed()
