@@ -20,28 +20,12 @@ Public Class Issue140DependentIndexTests
             "INSERT INTO FILEPROPERTIES (FILEID, PROPERTYID, PROPERTYVALUE) VALUES ('FL00000143', 'PR0002', 'Beta') END")
     End Sub
 
-    Private Shared Function Open(ByVal fileId As String) As PP
-        Dim f As New Form
-        Dim p As New PP With {.Dock = DockStyle.Fill}
-        f.Controls.Add(p)
-        f.Show()
-        p.clear_lkpProfile("UR0002", SqlServerFixture.ConnectionString)
-        p.GetLookupData(fileId, True)
-        p.AllowEdit = True
-        Application.DoEvents()
-        Return p
-    End Function
-
-    Private Shared Function Values(ByVal p As PP) As String()
-        Return Enumerable.Range(0, p.gvProfile.RowCount).Select(Function(i) p.gvProfile.GetRowCellValue(i, "PROPERTYVALUE").ToString).ToArray
-    End Function
-
     ' A file of the live profile with Country France opens with its Capital filled in from the lookup.
     <Fact>
     Public Sub ALiveProfileFillsADependentIndex()
-        Dim p As PP = Open("FL00000142")
+        Dim p As PP = ProfilePropertyTests.Open("FL00000142")
         Try
-            Assert.Equal({"France", "Paris"}, Values(p))
+            Assert.Equal({"France", "Paris"}, ProfilePropertyTests.Values(p))
         Finally
             p.FindForm().Dispose()
         End Try
@@ -50,9 +34,9 @@ Public Class Issue140DependentIndexTests
     ' A file kept with two Customers: the cross on the second one takes it away.
     <Fact>
     Public Sub TheCrossRemovesASecondStoredValue()
-        Dim p As PP = Open("FL00000143")
+        Dim p As PP = ProfilePropertyTests.Open("FL00000143")
         Try
-            Assert.Equal({"INV-0143", "Acme", "Beta"}, Values(p))
+            Assert.Equal({"INV-0143", "Acme", "Beta"}, ProfilePropertyTests.Values(p))
             Dim d As DataGridView = p.gdProfile.Controls.OfType(Of DataGridView)().First
             Dim r As System.Drawing.Rectangle = d.GetCellDisplayRectangle(d.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.DataPropertyName = "MINUS").Index, 2, False)
             Dim m As New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
@@ -60,7 +44,7 @@ Public Class Issue140DependentIndexTests
                 GetType(Control).GetMethod(ev, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(d, {m})
             Next
             Application.DoEvents()
-            Assert.Equal({"INV-0143", "Acme"}, Values(p))
+            Assert.Equal({"INV-0143", "Acme"}, ProfilePropertyTests.Values(p))
         Finally
             p.FindForm().Dispose()
         End Try

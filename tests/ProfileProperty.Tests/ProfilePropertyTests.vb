@@ -7,7 +7,7 @@ Public Class ProfilePropertyTests
     End Sub
 
     ' The grid as its hosts (009, 012, 013) create it: on a form, for user bob, with the indexes of a file loaded.
-    Private Shared Function Open(ByVal fileId As String) As PP
+    Friend Shared Function Open(ByVal fileId As String) As PP
         Dim f As New Form
         Dim p As New PP With {.Dock = DockStyle.Fill}
         f.Controls.Add(p)
@@ -19,7 +19,7 @@ Public Class ProfilePropertyTests
         Return p
     End Function
 
-    Private Shared Function Values(ByVal p As PP) As String()
+    Friend Shared Function Values(ByVal p As PP) As String()
         Return Enumerable.Range(0, p.gvProfile.RowCount).Select(Function(i) p.gvProfile.GetRowCellValue(i, "PROPERTYVALUE").ToString).ToArray
     End Function
 
