@@ -774,7 +774,7 @@ Partial Public Class ProfileProperty
                                             ' last column whose name differs from LOOKUP, compared
                                             ' case-insensitively. For example, result columns
                                             ' NAME, CODE with LOOKUP "name" give valumem "CODE",
-                                            ' NAME is then displayed and CODE is the value.
+                                            ' and CODE is then used for both display and value.
                                             ' With LOOKUP empty, column 0 is used for both.
                                             Dim displaymem As String = CStr(drprop("LOOKUP").ToString())
                                             Dim valumem As String = ""
