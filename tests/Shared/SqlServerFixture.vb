@@ -35,18 +35,24 @@ Partial Public NotInheritable Class SqlServerFixture
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "dvsb-tests-appdata")).FullName)
         Dim modMain As Type = Type.GetType("GalbeRio.ModMain, GalbeRio")
         If modMain IsNot Nothing Then modMain.GetField("show_error").SetValue(Nothing, False)
-        Dim l As New TcpListener(IPAddress.Loopback, 0)
-        l.Start()
-        Port = CType(l.LocalEndpoint, IPEndPoint).Port
-        l.Stop()
         Dim dir As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c, "\"c)
         Dim cfg As String = Path.GetFileName(Path.GetDirectoryName(dir))
         Do Until File.Exists(Path.Combine(dir, "stubs", "SqlServer", "SqlServer.csproj"))
             dir = Path.GetDirectoryName(dir)
         Loop
         Dim exe As String = Path.Combine(dir, "stubs", "SqlServer", "bin", cfg, "net48", "SqlServer.exe")
-        server = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("mono", """" & exe & """ " & Port & " """ & data & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        If Not (server.StandardOutput.ReadLine() & "").StartsWith("listening") Then Throw New InvalidOperationException("the SQL Server stand-in did not start: " & exe)
+        ' The free port is picked before the stand-in binds it: test hosts started together may take the same one, so a
+        ' start that fails is tried again on another port.
+        For attempt As Integer = 1 To 3
+            Dim l As New TcpListener(IPAddress.Loopback, 0)
+            l.Start()
+            Port = CType(l.LocalEndpoint, IPEndPoint).Port
+            l.Stop()
+            server = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("mono", """" & exe & """ " & Port & " """ & data & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            If (server.StandardOutput.ReadLine() & "").StartsWith("listening") Then Exit For
+            If Not server.HasExited Then server.Kill()
+            If attempt = 3 Then Throw New InvalidOperationException("the SQL Server stand-in did not start: " & exe)
+        Next
         Dim cs As New SqlConnectionStringBuilder With {.DataSource = "127.0.0.1," & Port, .UserID = "DVSBSA", .Password = "x",
             .InitialCatalog = "master", .Encrypt = True, .TrustServerCertificate = True}
         ScriptDir = If(Environment.GetEnvironmentVariable("DVSB_SQL_DIR"), Path.Combine(dir, "014_ServerApplication", "src"))
