@@ -18,13 +18,20 @@ namespace DBOperation.Tests
 
         public SqlServerFixture()
         {
-            var l = new TcpListener(IPAddress.Loopback, 0); l.Start(); Port = ((IPEndPoint)l.LocalEndpoint).Port; l.Stop();
             var dir = AppDomain.CurrentDomain.BaseDirectory.TrimEnd('/', '\\');
             var cfg = Path.GetFileName(Path.GetDirectoryName(dir)); // bin/<Configuration>/net48
             while (!File.Exists(Path.Combine(dir, "stubs", "SqlServer", "SqlServer.csproj"))) dir = Path.GetDirectoryName(dir.TrimEnd('/', '\\'));
             var exe = Path.Combine(dir, "stubs", "SqlServer", "bin", cfg, "net48", "SqlServer.exe");
-            server = Process.Start(new ProcessStartInfo("mono", "\"" + exe + "\" " + Port + " \"" + data + "\"") { UseShellExecute = false, RedirectStandardOutput = true });
-            if (server.StandardOutput.ReadLine()?.StartsWith("listening") != true) throw new InvalidOperationException("the SQL Server stand-in did not start: " + exe);
+            // The free port is picked before the stand-in binds it: test hosts started together may take the same one, so a
+            // start that fails is tried again on another port.
+            for (var attempt = 1; ; attempt++)
+            {
+                var l = new TcpListener(IPAddress.Loopback, 0); l.Start(); Port = ((IPEndPoint)l.LocalEndpoint).Port; l.Stop();
+                server = Process.Start(new ProcessStartInfo("mono", "\"" + exe + "\" " + Port + " \"" + data + "\"") { UseShellExecute = false, RedirectStandardOutput = true });
+                if (server.StandardOutput.ReadLine()?.StartsWith("listening") == true) break;
+                if (!server.HasExited) server.Kill();
+                if (attempt == 3) throw new InvalidOperationException("the SQL Server stand-in did not start: " + exe);
+            }
             using (var c = new SqlConnection(ConnectionString("master")))
             {
                 c.Open();
