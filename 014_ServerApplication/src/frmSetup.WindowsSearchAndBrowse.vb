@@ -376,7 +376,7 @@ NEXT_LINE:
                     End Try
                 End If
                 orcl_conn.Dispose()
-                ' A database holding other tables (SE20) is no success; frmSetup.4 blocks on it.
+                ' A database holding other tables (SE20) is no success; frmSetup.PageValidation blocks on it.
                 Return Not blnNotEmptyDb
             End If
         Catch ex As Exception
