@@ -7,7 +7,7 @@ Public Class WFHistoryTests
     Public Sub New(fx As SqlServerFixture)
     End Sub
 
-    ' The history button as the Server Manager sets it up (frmServer.3.vb): workflow tab or signature log.
+    ' The history button as the Server Manager sets it up (frmServer.Constructor.vb): workflow tab or signature log.
     Private Shared Function Host(ByVal forWhat As WF.HistoryFor) As WF
         Dim h As New WF
         h.UserID = "UR0001"
