@@ -24,7 +24,7 @@ namespace EvlaVia
         public enum ConvertPDFModule { WorkflowListing }
 
         /// <summary>The password of the end users' signing certificates: the one the Server Manager issues them under
-        /// (frmAddDigCert's pkcs12 export), as the explorer's and the signer's signing open them (Main.13, DigitalSign_svc).</summary>
+        /// (frmAddDigCert's pkcs12 export), as the explorer's and the signer's signing open them (Main.SignDocument, DigitalSign_svc).</summary>
         public static string strEndUsrCertpwd = "PFX_PASSWORD";
 
         #region settings, messages, logging
