@@ -1,4 +1,4 @@
-// The members of PropertyForm that its other parts (PropertyForm.2, .4) call and no file declares, written from their
+// The members of PropertyForm that its other parts (PropertyForm.PageLoad, .DisplayTab) call and no file declares, written from their
 // callers, the tables they fill (ViewState "DSProperty", Session "dtSecurity"/"dtSection") and, where NewCabinet has
 // the same helper, from its version there.
 using System;
