@@ -2598,7 +2598,7 @@ GO
 -- 2 folders checked out by USERID, 3 folders with flag FOLDERFLAG (name), 4/5/6 folders created/modified/accessed in
 -- the last DAYS days (by USERID when given), 7 the files and folders related to FOLDERID (GetFolderRelations: FILEID,
 -- FILEDESC, LOCATION; FILEFOLDERRELATION, either side), 8 the folders and files in FOLDERID
--- (the search's columns) and the security rows of their SEIDs. The API's folder details (Melranex.4.svc.cs) name a
+-- (the search's columns) and the security rows of their SEIDs. The API's folder details (Melranex.ProfilesAndFolderDetails.svc.cs) name a
 -- folder instead: FLAG 1 or 3 with FOLDERID, 2 with PATH give that folder and then its index values (PROPERTYNAME,
 -- PROPERTYVALUE); 6 with FOLDERNAME the folders whose name contains it. INCLUDEFILES/INCLUDECHILD are not used here.
 CREATE PROCEDURE API_FOLDERDETAIL @FLAG INT = NULL, @FOLDERID VARCHAR(10) = NULL, @PATH NVARCHAR(MAX) = NULL,
@@ -2668,7 +2668,7 @@ BEGIN
         WHERE V.FOLDERID IN (SELECT FOLDERID FROM FOLDERSTRUCTURE WHERE FOLDERID = @FOLDERID OR @FLAG = 2 AND DBO.NAMEPATH(FOLDERID, 'N') = @PATH)
 END
 GO
--- 023 EvlaVia's REST API (Melranex.2/3/4.svc.cs): file lists with the columns its file details read. FLAG: 1 the
+-- 023 EvlaVia's REST API (Melranex.SecurityAndFileDetails, .Files and .ProfilesAndFolderDetails.svc.cs): file lists with the columns its file details read. FLAG: 1 the
 -- file FILEID (15: the file at the name path PATH), then a 2nd result set of its index values (PROPERTYNAME,
 -- PROPERTYVALUE); 2 files whose name contains
 -- FILENAME; 17 files with flag FILEFLAG (name); 22/23/24 files modified/created/accessed in the last DAYS days (by
