@@ -10,7 +10,7 @@ Partial Public Class frmOpenvault
 
 #End Region
 
-    Private Sub frmImport_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmOpenvault_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' Both skin sets are registered before SkinSettings applies a stored skin name, so
             ' those names can be resolved.
