@@ -113,7 +113,7 @@ Partial Public Class frmOpenvault
     '--------------------------------------------------------------------------
     '“*” : Represent to all file with any extension.
     '“?” : present to only 1 character if many character on file name is no matter .
-    Private Sub MruEdit1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles mruSrchFldr.KeyPress
+    Private Sub mruSrchFldr_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles mruSrchFldr.KeyPress
         ' The flag is set on every key press, not only on Enter.
         blnSearch = True
         Dim strSearch As String

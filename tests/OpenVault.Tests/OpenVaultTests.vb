@@ -327,7 +327,7 @@ Public Class OpenVaultTests
     Private Shared Sub SearchByEnter(ByVal f As frmOpenvault, ByVal text As String)
         Dim box As DevExpress.XtraEditors.MRUEdit = Find(Of DevExpress.XtraEditors.MRUEdit)(f, "mruSrchFldr")
         box.Text = text
-        GetType(frmOpenvault).GetMethod("MruEdit1_KeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {box, New KeyPressEventArgs(ControlChars.Cr)})
+        GetType(frmOpenvault).GetMethod("mruSrchFldr_KeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {box, New KeyPressEventArgs(ControlChars.Cr)})
     End Sub
 
     ' "a*" finds the names that begin with "a", not every name holding an "a".
