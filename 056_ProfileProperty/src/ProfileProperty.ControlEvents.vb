@@ -209,7 +209,7 @@ Partial Public Class ProfileProperty
     ''' <summary>
     ''' Lets the host screen react when focus leaves the whole control.
     ''' </summary>
-    Private Sub ProfileProperties_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Leave
+    Private Sub ProfileProperty_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Leave
         Try
             RaiseEvent lostFocus_Profile()
         Catch ex As Exception
@@ -223,7 +223,7 @@ Partial Public Class ProfileProperty
     Private Sub ProfileProperty_Load(sender As Object, e As EventArgs) Handles MyBase.Load
     End Sub
 
-    Private Sub ProfileProperties_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
+    Private Sub ProfileProperty_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
     End Sub
 
     Private Sub gvProfile_CustomDrawCell(sender As Object, e As RowCellCustomDrawEventArgs) Handles gvProfile.CustomDrawCell
