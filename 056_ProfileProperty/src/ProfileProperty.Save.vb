@@ -27,7 +27,7 @@ Partial Public Class ProfileProperty
     ''' fails, when an auto-filled folder profile blocks the edit, or when any exception is caught.
     ''' </summary>
     Public Function save_Property(Optional ByVal blnsilent As Boolean = False) As Boolean
-        Dim bytresult As Boolean = True
+        Dim blnAllBlank As Boolean = True
         Dim strer As String
         Dim strey As String
         Dim strez As String
@@ -87,11 +87,11 @@ Partial Public Class ProfileProperty
 
                 Dim I As Integer
 
-                ' bytresult stays True only when every trimmed value is blank, and also when the
+                ' blnAllBlank stays True only when every trimmed value is blank, and also when the
                 ' grid has no rows. That case takes the clear-all branch.
                 For I = 0 To gvProfile.RowCount - 1
                     If gvProfile.GetRowCellValue(I, "PROPERTYVALUE").ToString.Trim <> "" Then
-                        bytresult = False
+                        blnAllBlank = False
                         Exit For
                     End If
                 Next
@@ -114,7 +114,7 @@ Partial Public Class ProfileProperty
                 DirectCast(gdProfile.DataSource, DataTable).AcceptChanges()
 
                 objval = Me.lkpProfile.EditValue
-                If bytresult = True Then   'All master property values are blank, so need to clear all values from container table rather than update and delete from fileproperties , folderproperties table
+                If blnAllBlank = True Then   'All master property values are blank, so need to clear all values from container table rather than update and delete from fileproperties , folderproperties table
 
                     ' The prefix is tested on the last path segment of the ID.
                     If Path.GetFileName(strFlFldrId).ToUpper(Cl_En).StartsWith("FL") Then
