@@ -28,7 +28,7 @@ Partial Public Class ProfileProperty
     ''' </summary>
     Public Function save_Property(Optional ByVal blnsilent As Boolean = False) As Boolean
         Dim blnAllBlank As Boolean = True
-        Dim strer As String
+        Dim strProfQry As String
         Dim strey As String
         Dim strez As String
         Try
@@ -125,12 +125,12 @@ Partial Public Class ProfileProperty
                     ObjDB.cmdExecuteNonQuery(strQry, Nothing, Nothing, Nothing, Nothing)
 
                     If strFlFldrId.ToUpper(Cl_En).StartsWith("FL") Then
-                        strer = "UPDATE CONTAINER SET PROFID= '" & Replace(objval, "'", "''") & "' WHERE FILEID= '" & Replace(strFlFldrId, "'", "''") & "'"
+                        strProfQry = "UPDATE CONTAINER SET PROFID= '" & Replace(objval, "'", "''") & "' WHERE FILEID= '" & Replace(strFlFldrId, "'", "''") & "'"
                     ElseIf strFlFldrId.ToUpper(Cl_En).StartsWith("FD") Then
-                        strer = "UPDATE FOLDERSTRUCTURE SET PROFID= '" & Replace(objval, "'", "''") & "' WHERE FOLDERID= '" & Replace(strFlFldrId, "'", "''") & "'"
+                        strProfQry = "UPDATE FOLDERSTRUCTURE SET PROFID= '" & Replace(objval, "'", "''") & "' WHERE FOLDERID= '" & Replace(strFlFldrId, "'", "''") & "'"
                     End If
 
-                    ObjDB.cmdExecuteNonQuery(strer, Nothing, Nothing, Nothing, Nothing)
+                    ObjDB.cmdExecuteNonQuery(strProfQry, Nothing, Nothing, Nothing, Nothing)
                     If logText <> "" Then
                         Dim e1 As New Audit_Event_Args
                         e1.fid = Path.GetFileName(strFlFldrId)
