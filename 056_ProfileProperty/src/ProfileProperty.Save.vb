@@ -29,8 +29,8 @@ Partial Public Class ProfileProperty
     Public Function save_Property(Optional ByVal blnsilent As Boolean = False) As Boolean
         Dim blnAllBlank As Boolean = True
         Dim strProfQry As String
-        Dim strey As String
-        Dim strez As String
+        Dim strPropIds As String
+        Dim strPropValues As String
         Try
             ' Commits the cell being edited, so the checks below see its value.
             If gvProfile.IsEditing Then
@@ -212,41 +212,41 @@ Partial Public Class ProfileProperty
                     arrayLiveProp = GetLiveMasterPropIDs() 'get propertyids of masters which are used by live profiles
 
                     For z As Int16 = 0 To gvProfile.RowCount - 1
-                        'if ((live profile is used and profileproperty is used by live) or live profile is not used) and propertyvalue is not blank then add its propertyid in strey and propertyvalue to strez
+                        'if ((live profile is used and profileproperty is used by live) or live profile is not used) and propertyvalue is not blank then add its propertyid in strPropIds and propertyvalue to strPropValues
                         If (((blnIsLive_Profile = True) And (arrayLiveProp.Contains(gvProfile.GetRowCellValue(z, "PROPERTYID").ToString))) Or (blnIsLive_Profile = False)) AndAlso (gvProfile.GetRowCellValue(z, "PROPERTYVALUE").ToString.Trim <> "") Then
 
-                            ' strey starts as Nothing, which VB treats as equal to "", so the
+                            ' strPropIds starts as Nothing, which VB treats as equal to "", so the
                             ' first ID is stored without a leading separator.
-                            If strey = "" Then
-                                strey = gvProfile.GetRowCellValue(z, "PROPERTYID")
+                            If strPropIds = "" Then
+                                strPropIds = gvProfile.GetRowCellValue(z, "PROPERTYID")
                             Else
-                                strey = strey & "♠" & gvProfile.GetRowCellValue(z, "PROPERTYID")
+                                strPropIds = strPropIds & "♠" & gvProfile.GetRowCellValue(z, "PROPERTYID")
                             End If
 
-                            If strez = "" Then
+                            If strPropValues = "" Then
                                 If gvProfile.GetRowCellValue(z, "DATATYPE").ToString.ToUpper(Cl_En) = "DATE" Then
                                     If gvProfile.GetRowCellValue(z, "PROPERTYVALUE").ToString.Trim <> "" Then
                                         ' Date values are converted before they are joined into
                                         ' the list.
-                                        strez = String_to_Date(gvProfile.GetRowCellValue(z, "PROPERTYVALUE"))
+                                        strPropValues = String_to_Date(gvProfile.GetRowCellValue(z, "PROPERTYVALUE"))
                                     Else
-                                        strez = strez
+                                        strPropValues = strPropValues
                                     End If
                                 Else
-                                    strez = gvProfile.GetRowCellValue(z, "PROPERTYVALUE").ToString.Trim
+                                    strPropValues = gvProfile.GetRowCellValue(z, "PROPERTYVALUE").ToString.Trim
                                 End If
                             Else
                                 If gvProfile.GetRowCellValue(z, "DATATYPE").ToString.ToUpper(Cl_En) = "DATE" Then
                                     If gvProfile.GetRowCellValue(z, "PROPERTYVALUE").ToString.Trim <> "" Then
-                                        strez = strez & "♠" & String_to_Date(gvProfile.GetRowCellValue(z, "PROPERTYVALUE"))
+                                        strPropValues = strPropValues & "♠" & String_to_Date(gvProfile.GetRowCellValue(z, "PROPERTYVALUE"))
                                     Else
-                                        strez = strez & "♠"
+                                        strPropValues = strPropValues & "♠"
                                     End If
                                 Else
                                     If gvProfile.GetRowCellValue(z, "PROPERTYVALUE").ToString.Trim <> "" Then
-                                        strez = strez & "♠" & gvProfile.GetRowCellValue(z, "PROPERTYVALUE").ToString.Trim
+                                        strPropValues = strPropValues & "♠" & gvProfile.GetRowCellValue(z, "PROPERTYVALUE").ToString.Trim
                                     Else
-                                        strez = strez & "♠"
+                                        strPropValues = strPropValues & "♠"
                                     End If
                                 End If
                             End If
@@ -255,10 +255,10 @@ Partial Public Class ProfileProperty
                     ' Both lists end with a trailing "♠". For example, IDs 5 and 7 with values "x"
                     ' and "y" give "5♠7♠" and "x♠y♠". When no row qualifies, each list is just
                     ' "♠".
-                    strey = strey & "♠"
-                    strez = strez & "♠"
+                    strPropIds = strPropIds & "♠"
+                    strPropValues = strPropValues & "♠"
                     ' Dynamic data is updated before the property rows are deleted and rewritten.
-                    UpdateFilfolderDynamicData(strey, strez)
+                    UpdateFilfolderDynamicData(strPropIds, strPropValues)
                     '----------------------------------------------------------------------------------
                     If Path.GetFileName(strFlFldrId).ToUpper(Cl_En).StartsWith("FL") Then
                         ' All existing property rows for the item are deleted before the procedure
@@ -279,8 +279,8 @@ Partial Public Class ProfileProperty
                     arrParam1.Add("PROFILEID")
                     arrParam1.Add("USERID")
 
-                    arrValue1.Add(strey)
-                    arrValue1.Add(strez)
+                    arrValue1.Add(strPropIds)
+                    arrValue1.Add(strPropValues)
                     arrValue1.Add(Path.GetFileName(strFlFldrId))
                     arrValue1.Add(objval)
                     arrValue1.Add(strUserID)
