@@ -1,14 +1,14 @@
 Partial Class frmOpenvault
     Inherits DevExpress.XtraEditors.XtraForm
 
-    Public Sub New(ByVal struid As String, ByVal strFlag As String, Optional ByVal strFileName As String = "", Optional ByVal blnMultiple As Boolean = False, Optional ByVal strFilter As String = "*.msg", Optional ByVal DefaultLocation As String = "DV", Optional ByVal blnAddinsAttmt As Boolean = False, Optional ByVal intCallFrom1 As OpenVaultCallFrom = OpenVaultCallFrom.Client)
+    Public Sub New(ByVal struid As String, ByVal strFlag As String, Optional ByVal strFileName As String = "", Optional ByVal blnMultiple As Boolean = False, Optional ByVal strFilter As String = "*.msg", Optional ByVal DefaultLocation As String = "DV", Optional ByVal blnAddinsAttmt As Boolean = False, Optional ByVal callFrom As OpenVaultCallFrom = OpenVaultCallFrom.Client)
         Dim strConn As String
         Dim strPwd As String
         Dim strDBName As String
         Dim strInstance As String
         Dim strServerName As String
         Try
-            modOpenvault.IntCallFrom = CType(intCallFrom1, modOpenvault.OpenVaultCallFrom)
+            modOpenvault.IntCallFrom = CType(callFrom, modOpenvault.OpenVaultCallFrom)
             If modOpenvault.IntCallFrom = modOpenvault.OpenVaultCallFrom.Client OrElse modOpenvault.IntCallFrom = modOpenvault.OpenVaultCallFrom.Retention_Client Then
                 Using regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", False)
                     strServerName = CStr(regKey.GetValue("Server"))
