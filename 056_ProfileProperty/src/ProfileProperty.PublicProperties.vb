@@ -27,7 +27,7 @@ Partial Class ProfileProperty
                     ' Rows with an empty DEPENDENTON are skipped whole, so their PROPERTYIDS are
                     ' not counted as master properties.
                     If drwExtProp.Item("DEPENDENTON").ToString.Trim <> "" Then   ' check whether master property exists.
-                        Dim depProps() As String = CType(drwExtProp.Item("DEPENDENTON").ToString.Split(","), String())    ' split multiple dependent property ids into an array
+                        Dim depProps() As String = drwExtProp.Item("DEPENDENTON").ToString.Split(",")    ' split multiple dependent property ids into an array
                         For Each depProp As String In depProps     ' for each property.
                             If depProp.Trim <> "" Then   ' avoid empty property id.
                                 ' Trim is only used for the empty check; the untrimmed ID is
