@@ -19,7 +19,7 @@ Partial Public Class ProfileProperty
 
             Dim view As DevExpress.XtraGrid.Views.Grid.GridView = CType(sender, GridView)
             Dim currentID As String = CStr(view.GetRowCellValue(e.RowHandle, view.Columns("PROPERTYID")))
-            If e.Column Is CType(sender, GridView).Columns("PROPERTYVALUE") Then
+            If e.Column Is view.Columns("PROPERTYVALUE") Then
                 If view.GetRowCellValue(e.RowHandle, view.Columns("DATATYPE")).ToString().ToUpper(Cl_En) = "USERGROUP" Then
 
                     If dtExt_prop.Rows.Count <> 0 Then
