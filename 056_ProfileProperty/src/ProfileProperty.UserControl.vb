@@ -40,7 +40,7 @@ Partial Public Class ProfileProperty
             ' for properties that are not listed there.
             If dtExt_prop.Rows.Count = 0 Then
 
-                If e.Column Is (CType(sender, GridView).Columns("PROPERTYVALUE")) Then
+                If e.Column Is (gv.Columns("PROPERTYVALUE")) Then
                     If blnShowDynProp And (gv.GetRowCellValue(e.RowHandle, "PROPERTYFLAG").ToString() = "3") Then
                         ' Locked dynamic rows are read-only text for non-admins. USERGROUP rows
                         ' are skipped here so the USERGROUP block below can set ReadOnly on the
@@ -593,8 +593,7 @@ Partial Public Class ProfileProperty
                     End If
                 End If
             Else
-                If e.Column Is (CType(sender, GridView).Columns("PROPERTYVALUE")) Then
-                    gv = CType(sender, GridView)
+                If e.Column Is (gv.Columns("PROPERTYVALUE")) Then
                     Dim PID As String = CStr(gv.GetRowCellValue(e.RowHandle, gv.Columns("PROPERTYID")))
                     If gv.GetRowCellValue(e.RowHandle, gv.Columns("DATATYPE")).ToString().ToUpper(Cl_En) = "STATIC" Or gv.GetRowCellValue(e.RowHandle, gv.Columns("DATATYPE")).ToString().ToUpper(Cl_En) = "TEXT" Or gv.GetRowCellValue(e.RowHandle, gv.Columns("DATATYPE")).ToString().ToUpper(Cl_En) = "DATE" Or gv.GetRowCellValue(e.RowHandle, gv.Columns("DATATYPE")).ToString().ToUpper(Cl_En) = "NUMERIC" Or gv.GetRowCellValue(e.RowHandle, gv.Columns("DATATYPE")).ToString().ToUpper(Cl_En) = "USERGROUP" Then
                         Dim isLeadprop As Boolean = False
