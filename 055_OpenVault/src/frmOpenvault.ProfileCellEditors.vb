@@ -46,7 +46,7 @@ Partial Public Class frmOpenvault
             vwSelectedView = CType(sender, GridView)
             ' Only the PROPERTYVALUE column gets a per-row editor. Other columns keep their
             ' own editors.
-            If e.Column Is CType(sender, GridView).Columns("PROPERTYVALUE") Then
+            If e.Column Is vwSelectedView.Columns("PROPERTYVALUE") Then
                 Dim pid As String
                 pid = vwSelectedView.GetRowCellValue(e.RowHandle, vwSelectedView.Columns("PROPERTYID")).ToString
 
