@@ -37,7 +37,7 @@ Partial Class ProfileProperty
                                 End If
                             End If
                         Next
-                        Dim masterProps() As String = CType(drwExtProp.Item("PROPERTYIDS").ToString.Split(","), String())    ' split multiple resultant property ids into an array
+                        Dim masterProps() As String = drwExtProp.Item("PROPERTYIDS").ToString.Split(",")    ' split multiple resultant property ids into an array
                         For Each masterProp As String In masterProps  ' for each property.
                             If masterProp.Trim <> "" And Not arlMasterPropIDs.Contains(masterProp) Then   ' avoid duplicate property and empty property id to add into master array.
                                 arlMasterPropIDs.Add(masterProp)
