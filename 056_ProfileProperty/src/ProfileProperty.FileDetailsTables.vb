@@ -47,7 +47,7 @@ Partial Public Class ProfileProperty
             dt.Columns.AddRange(dcDynamicProp)
             Return dt
         Catch ex As Exception
-            WriteLog(CStr(ex.ToString))
+            WriteLog(ex.ToString)
             If show_error = True Then
                 MsgBox(ex.ToString)
             End If
@@ -80,7 +80,7 @@ Partial Public Class ProfileProperty
             dtF.Columns.AddRange(dcDynamicFILE)
             Return dtF
         Catch ex As Exception
-            WriteLog(CStr(ex.ToString))
+            WriteLog(ex.ToString)
             If show_error = True Then
                 MsgBox(ex.ToString)
             End If
@@ -142,7 +142,7 @@ Partial Public Class ProfileProperty
             strpropertyid = propid
 
         Catch ex As Exception
-            WriteLog(CStr(ex.ToString))
+            WriteLog(ex.ToString)
             If show_error = True Then
                 MsgBox(ex.ToString)
             End If
@@ -212,7 +212,7 @@ Partial Public Class ProfileProperty
             Next
             strpropertyvalue = propval
         Catch ex As Exception
-            WriteLog(CStr(ex.ToString))
+            WriteLog(ex.ToString)
             If show_error = True Then
                 MsgBox(ex.ToString)
             End If
@@ -411,7 +411,7 @@ Partial Public Class ProfileProperty
             Return True
 
         Catch ex As Exception
-            WriteLog(CStr(ex.ToString))
+            WriteLog(ex.ToString)
             If show_error = True Then
                 MsgBox(ex.ToString)
             End If
@@ -438,7 +438,7 @@ Partial Public Class ProfileProperty
             End If
 
         Catch ex As Exception
-            WriteLog(CStr(ex.ToString))
+            WriteLog(ex.ToString)
             If show_error = True Then
                 MsgBox(ex.ToString)
             End If
