@@ -657,7 +657,7 @@ Partial Public Class ProfileProperty
 
 
                                             For Each dr As DataRow In dslkp.Tables(PID).Rows
-                                                Dim grpID As String = CStr(dr(0).ToString())
+                                                Dim grpID As String = dr(0).ToString()
                                                 Dim imgconvert As New System.Drawing.ImageConverter
                                                 If Not grpID = "" Then
                                                     If grpID.StartsWith("UR") = True Then
@@ -775,14 +775,14 @@ Partial Public Class ProfileProperty
                                             ' NAME, CODE with LOOKUP "name" give valumem "CODE",
                                             ' and CODE is then used for both display and value.
                                             ' With LOOKUP empty, column 0 is used for both.
-                                            Dim displaymem As String = CStr(drprop("LOOKUP").ToString())
+                                            Dim displaymem As String = drprop("LOOKUP").ToString()
                                             Dim valumem As String = ""
 
                                             .PopulateViewColumns()
                                             .PopupWidthMode = PopupWidthMode.UseEditorWidth
                                             For Each col As Object In dslkp.Tables(PID).Columns
                                                 If col.ToString().ToUpper(Cl_En) <> displaymem.ToUpper(Cl_En) Then
-                                                    valumem = CStr(col.ToString())
+                                                    valumem = col.ToString()
                                                 End If
                                             Next
 
@@ -835,9 +835,9 @@ Partial Public Class ProfileProperty
                                             ' PROPERTYIDS lists the properties that share the
                                             ' query's result. The query text holds one placeholder
                                             ' per dependency, written as the id in braces.
-                                            Dim aryDepOn() As String = CStr(drprop("DEPENDENTON").ToString()).Split(New Char() {","c})
+                                            Dim aryDepOn() As String = drprop("DEPENDENTON").ToString().Split(New Char() {","c})
                                             Dim strProfQuery As String = CStr(drprop("QUERY"))
-                                            Dim aryProIDs() As String = CStr(drprop("PROPERTYIDS").ToString()).Split(New Char() {","c})
+                                            Dim aryProIDs() As String = drprop("PROPERTYIDS").ToString().Split(New Char() {","c})
                                             For Each dependOn As String In aryDepOn
                                                 Dim drDepPropValue() As DataRow = dtProp.Select("PROPERTYID='" & dependOn & "'")
                                                 If drDepPropValue.Count > 0 Then
@@ -867,7 +867,7 @@ Partial Public Class ProfileProperty
                                                     ' the k-th id, which is why dr(i) and _index are
                                                     ' used as column positions further down.
                                                     For i As Integer = 0 To CInt(aryProIDs.Count - 1)
-                                                        If Not CStr(aryProIDs(i).ToString()) = "" Then
+                                                        If Not aryProIDs(i).ToString() = "" Then
                                                             If i = 0 Then
                                                                 Dim htInputLKP As New ArrayList
                                                                 Dim htValueLKP As New ArrayList
@@ -934,7 +934,7 @@ Partial Public Class ProfileProperty
                                                                             ' with "GR" get it from GROUPMASTER.GROUPNAME. Any
                                                                             ' other id is left without UID or UNAME. Each such
                                                                             ' row costs one extra database call.
-                                                                            Dim grpID As String = CStr(dr(i).ToString())
+                                                                            Dim grpID As String = dr(i).ToString()
                                                                             Dim imgconvert As New System.Drawing.ImageConverter
                                                                             If Not grpID = "" Then
                                                                                 If grpID.StartsWith("UR") = True Then
@@ -977,7 +977,7 @@ Partial Public Class ProfileProperty
                                                                         Dim picidchk As String = drdd(0)("DATATYPE")
                                                                         If picidchk.ToUpper(Cl_En) = "DATE" Then
                                                                             For Each dr As DataRow In dslkp.Tables(aryProIDs(i)).Rows
-                                                                                Dim dtISODate As DateTime = ConvertISODate(CStr(dr(i).ToString()))
+                                                                                Dim dtISODate As DateTime = ConvertISODate(dr(i).ToString())
                                                                                 If Not dtISODate = Date.MinValue Then
                                                                                     dr(i) = dtISODate.Date.ToShortDateString()
                                                                                 Else
@@ -1003,7 +1003,7 @@ Partial Public Class ProfileProperty
 
 
                                                                             For Each dr As DataRow In dslkp.Tables(aryProIDs(i)).Rows
-                                                                                Dim grpID As String = CStr(dr(i).ToString())
+                                                                                Dim grpID As String = dr(i).ToString()
                                                                                 Dim imgconvert As New System.Drawing.ImageConverter
                                                                                 If Not grpID = "" Then
                                                                                     If grpID.StartsWith("UR") = True Then
