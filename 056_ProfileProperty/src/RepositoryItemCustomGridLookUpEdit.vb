@@ -140,8 +140,7 @@ Public Class MyButtonEditPainter
     End Sub
 
     Private Function GetStringWithoutQuotes(ByVal findText As String) As String
-        Dim searchText As String = findText.ToLower().Replace(ControlChars.Quote, String.Empty)
-        Return searchText
+        Return findText.ToLower().Replace(ControlChars.Quote, String.Empty)
     End Function
     Private Function FindSubStringStartPosition(ByVal dispalyText As String, ByVal findText As String) As Integer
         Dim searchText As String = GetStringWithoutQuotes(findText)
