@@ -181,7 +181,7 @@ Partial Public Class frmOpenvault
         Dim iconthis As Integer
         Try
             If Me.lvdrfl.SelectedItems.Count > 0 Then
-                iconthis = CType(Me.lvdrfl.SelectedItems(0).ImageIndex, Integer)
+                iconthis = Me.lvdrfl.SelectedItems(0).ImageIndex
             End If
             If blndra = False Then
                 Me.trvDir.BeginUnboundLoad()
@@ -293,7 +293,7 @@ Partial Public Class frmOpenvault
         Try
 
             If Me.lvdrfl.SelectedItems.Count > 0 Then
-                iconthis = CType(Me.lvdrfl.SelectedItems(0).ImageIndex, Integer)
+                iconthis = Me.lvdrfl.SelectedItems(0).ImageIndex
             End If
             Dim fadrnode1 As TreeListNode
             ' When blndra is True the tree is left as it is, and only the file list is loaded
