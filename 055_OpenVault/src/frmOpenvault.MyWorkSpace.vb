@@ -557,7 +557,7 @@ Partial Public Class frmOpenvault
             ' The MRU list is loaded from user setting 46 only when IntCallFrom is 0.
             If CInt(IntCallFrom) = 0 Then
 
-                strfilename_mru = objUserDefaults.GetTagCodeValue(CType(46, UserSettings.UserProperty), Nothing)
+                strfilename_mru = objUserDefaults.GetTagCodeValue(UserSettings.UserProperty.FileNameMRU, Nothing)
                 Fill_DtFileName()
                 FillMruFileName(Me.MruFilename)
             End If
@@ -591,7 +591,7 @@ Partial Public Class frmOpenvault
             End If
 
 
-            objUserDefaults.SetTagCodeValue(CType(46, UserSettings.UserProperty), strfilename_mru)
+            objUserDefaults.SetTagCodeValue(UserSettings.UserProperty.FileNameMRU, strfilename_mru)
         Catch ex As Exception
             WriteLog(ex.ToString)
             If show_error = True Then MessageBox.Show(ex.ToString)
