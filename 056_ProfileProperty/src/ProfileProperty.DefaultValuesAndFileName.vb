@@ -322,8 +322,8 @@ Partial Public Class ProfileProperty
                                 Dim dtArray As String() = dr("PROPERTYVALUE").ToString.Split(" "c)
                                 If strXformedName.Contains(dr("PROPERTYID").ToString & ": DD") Then
                                     If dtArray(0) <> "" Then
-                                        Dim strdate As DateTime = Convert.ToDateTime(dtArray(0))
-                                        strXformedName = strXformedName.Replace(dr("PROPERTYID").ToString & ": DD", strdate.ToString("dd"))
+                                        Dim dtDate As DateTime = Convert.ToDateTime(dtArray(0))
+                                        strXformedName = strXformedName.Replace(dr("PROPERTYID").ToString & ": DD", dtDate.ToString("dd"))
                                     Else
                                         strXformedName = strXformedName.Replace(dr("PROPERTYID").ToString & ": DD", dtArray(0))
                                     End If
@@ -331,8 +331,8 @@ Partial Public Class ProfileProperty
                                 End If
                                 If strXformedName.Contains(dr("PROPERTYID").ToString & ": MMM") Then
                                     If dtArray(0) <> "" Then
-                                        Dim strdate As DateTime = Convert.ToDateTime(dtArray(0))
-                                        strXformedName = strXformedName.Replace(dr("PROPERTYID").ToString & ": MMM", strdate.ToString("MMM"))
+                                        Dim dtDate As DateTime = Convert.ToDateTime(dtArray(0))
+                                        strXformedName = strXformedName.Replace(dr("PROPERTYID").ToString & ": MMM", dtDate.ToString("MMM"))
                                     Else
                                         strXformedName = strXformedName.Replace(dr("PROPERTYID").ToString & ": MMM", dtArray(0))
                                     End If
@@ -343,8 +343,8 @@ Partial Public Class ProfileProperty
                                 ' become the two-digit month followed by a stray "M".
                                 If strXformedName.Contains(dr("PROPERTYID").ToString & ": MM") Then
                                     If dtArray(0) <> "" Then
-                                        Dim strdate As DateTime = Convert.ToDateTime(dtArray(0))
-                                        strXformedName = strXformedName.Replace(dr("PROPERTYID").ToString & ": MM", strdate.ToString("MM"))
+                                        Dim dtDate As DateTime = Convert.ToDateTime(dtArray(0))
+                                        strXformedName = strXformedName.Replace(dr("PROPERTYID").ToString & ": MM", dtDate.ToString("MM"))
                                     Else
                                         strXformedName = strXformedName.Replace(dr("PROPERTYID").ToString & ": MM", dtArray(0))
                                     End If
@@ -352,8 +352,8 @@ Partial Public Class ProfileProperty
                                 End If
                                 If strXformedName.Contains(dr("PROPERTYID").ToString & ": YYYY") Then
                                     If dtArray(0) <> "" Then
-                                        Dim strdate As DateTime = Convert.ToDateTime(dtArray(0))
-                                        strXformedName = strXformedName.Replace(dr("PROPERTYID").ToString & ": YYYY", strdate.ToString("yyyy"))
+                                        Dim dtDate As DateTime = Convert.ToDateTime(dtArray(0))
+                                        strXformedName = strXformedName.Replace(dr("PROPERTYID").ToString & ": YYYY", dtDate.ToString("yyyy"))
                                     Else
                                         strXformedName = strXformedName.Replace(dr("PROPERTYID").ToString & ": YYYY", dtArray(0))
 
