@@ -93,19 +93,19 @@ Partial Public Class ProfileProperty
     End Function
     Private Function validatedatetimemask(ByVal strval As String, ByVal mask As String, ByVal culture As CultureInfo, ByVal STRSAMPLE As String) As Boolean
         Try
-            Dim strformat As Date
-            If Date.TryParse(strval, culture, System.Globalization.DateTimeStyles.None, strformat) Then
+            Dim dtValue As Date
+            If Date.TryParse(strval, culture, System.Globalization.DateTimeStyles.None, dtValue) Then
                 ' The value must survive a round trip: parse it, format it with the mask, and
                 ' compare with the input. With en-US and mask "MM/dd/yyyy", "1/2/2024" parses but
                 ' formats as "01/02/2024", so it is rejected and "01/02/2024" is offered when
                 ' there is no sample.
-                If strformat.ToString(mask, culture) = strval Then
+                If dtValue.ToString(mask, culture) = strval Then
                     Return True
                 Else
                     If STRSAMPLE <> "" Then
                         STRERRORSTRING = "Correct format is:" & STRSAMPLE
                     Else
-                        STRERRORSTRING = "Correct format is:" & strformat.ToString(mask, culture)
+                        STRERRORSTRING = "Correct format is:" & dtValue.ToString(mask, culture)
                     End If
                     Return False
                 End If
@@ -133,16 +133,16 @@ Partial Public Class ProfileProperty
     End Function
     Private Function validatenumericemask(ByVal strval As String, ByVal mask As String, ByVal culture As CultureInfo, ByVal STRSAMPLE As String) As Boolean
         Try
-            Dim strformat As Decimal
-            If Decimal.TryParse(strval, System.Globalization.NumberStyles.Any, culture, strformat) Then
+            Dim decValue As Decimal
+            If Decimal.TryParse(strval, System.Globalization.NumberStyles.Any, culture, decValue) Then
                 ' Same round trip for numbers. NumberStyles.Any accepts signs, separators and
                 ' currency symbols, but the mask output must match exactly. With mask "0.00", "5"
                 ' becomes "5.00" and is rejected.
-                If strformat.ToString(mask, culture) = strval Then
+                If decValue.ToString(mask, culture) = strval Then
                     Return True
                 Else
                     If STRSAMPLE = "" Then
-                        STRERRORSTRING = "Correct format is:" & strformat.ToString(mask, culture)
+                        STRERRORSTRING = "Correct format is:" & decValue.ToString(mask, culture)
                     Else
                         STRERRORSTRING = "Correct format is:" & STRSAMPLE
                     End If
