@@ -684,10 +684,10 @@ Partial Public Class ProfileProperty
                                         ' null.
                                         If gv.GetRowCellValue(e.RowHandle, gv.Columns("PROPERTYVALUE")) IsNot DBNull.Value AndAlso Not gv.GetRowCellValue(e.RowHandle, gv.Columns("PROPERTYVALUE")).ToString().Trim() = String.Empty Then
 
-                                            Dim dsrow As String = dslkp.Tables(PID).Columns(0).ColumnName
+                                            Dim strColName As String = dslkp.Tables(PID).Columns(0).ColumnName
 
                                             Dim qrheck = From q In dslkp.Tables(PID)
-                                                          Where CStr(q.Item(dsrow)) = CStr(gv.GetRowCellValue(e.RowHandle, gv.Columns("PROPERTYVALUE"))).Trim()
+                                                          Where CStr(q.Item(strColName)) = CStr(gv.GetRowCellValue(e.RowHandle, gv.Columns("PROPERTYVALUE"))).Trim()
                                                           Select q
 
 
@@ -1057,7 +1057,7 @@ Partial Public Class ProfileProperty
                                                         _index = i
                                                     End If
                                                 Next
-                                                Dim dsrow As String = dslkp.Tables(PID).Columns(_index).ColumnName
+                                                Dim strColName As String = dslkp.Tables(PID).Columns(_index).ColumnName
                                                 Dim repPicture As DevExpress.XtraEditors.Repository.RepositoryItemPictureEdit
                                                 repPicture = New DevExpress.XtraEditors.Repository.RepositoryItemPictureEdit
                                                 repPicture.ReadOnly = True
@@ -1125,10 +1125,10 @@ Partial Public Class ProfileProperty
                                                     If Not (gv.GetRowCellValue(e.RowHandle, gv.Columns("PROPERTYVALUE")) Is DBNull.Value) Then
                                                         If Not (gv.GetRowCellValue(e.RowHandle, gv.Columns("PROPERTYVALUE")).ToString().Trim() = String.Empty) Then
 
-                                                            Dim dsrow As String = dslkp.Tables(PID).Columns(_index).ColumnName
+                                                            Dim strColName As String = dslkp.Tables(PID).Columns(_index).ColumnName
 
                                                             Dim qrheck = From q In dslkp.Tables(PID)
-                                                                          Where CStr(q.Item(dsrow)) = CStr(gv.GetRowCellValue(e.RowHandle, gv.Columns("PROPERTYVALUE"))).Trim()
+                                                                          Where CStr(q.Item(strColName)) = CStr(gv.GetRowCellValue(e.RowHandle, gv.Columns("PROPERTYVALUE"))).Trim()
                                                                           Select q
 
 
