@@ -326,7 +326,7 @@ Partial Public Class ProfileProperty
             strfilenamepath = strFlNmPath
             StrWFID = WFID
             StrNotes = docNotes
-            StrFlagID = FlagID
+            intFlagID = FlagID
             setFiledetailsprofiledata = True
         Catch ex As Exception
             WriteLog(ex.ToString)

@@ -301,7 +301,7 @@ Partial Public Class ProfileProperty
                     ' OCR and FLAGID are converted directly, so these columns must hold numbers
                     ' for this row.
                     iOCR = CInt(dr.Item("OCR"))
-                    StrFlagID = CShort(dr.Item("FLAGID").ToString)
+                    intFlagID = CShort(dr.Item("FLAGID").ToString)
                     StrWFID = dr.Item("WFID").ToString
                     StrNotes = dr.Item("DOCNOTES").ToString
                     strfoldernamepath = dr.Item("FOLDERNAMEPATH").ToString
@@ -318,7 +318,7 @@ Partial Public Class ProfileProperty
                 Sectionid = ""
                 FilenamePath = ""
                 iOCR = 0
-                StrFlagID = -1
+                intFlagID = -1
                 StrWFID = ""
                 StrNotes = ""
                 strfoldernamepath = ""

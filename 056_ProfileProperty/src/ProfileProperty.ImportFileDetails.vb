@@ -305,7 +305,7 @@ Partial Public Class ProfileProperty
             strfilenamepath = strFlNmPath
             StrWFID = WFID
             StrNotes = docNotes
-            StrFlagID = FlagID
+            intFlagID = FlagID
             Return True
         Catch ex As Exception
             WriteLog(ex.ToString)

@@ -203,14 +203,14 @@ Partial Class ProfileProperty
     End Property
     Public Property FlagID() As Object
         Get
-            Return StrFlagID
+            Return intFlagID
         End Get
         Set(ByVal value As Object)
             ' DBNull becomes -1; CShort throws for values outside -32768 to 32767.
             If value IsNot DBNull.Value Then
-                StrFlagID = CShort(value)
+                intFlagID = CShort(value)
             Else
-                StrFlagID = -1
+                intFlagID = -1
             End If
         End Set
     End Property

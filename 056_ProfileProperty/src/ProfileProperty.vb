@@ -172,7 +172,7 @@ Partial Public Class ProfileProperty
     Private blnFillpropVal As Boolean
     Private blnRightPanelProfile As Boolean = False
     Private strProfId, strFilename, StrDesc, strsectionid, StrNotes, StrWFID As String
-    Private StrFlagID As Short
+    Private intFlagID As Short
     Private strfolderpath, strfoldernamepath, strfilenamepath As String
     Private _GridBorerStyle As Boolean
     Private _ProfProLostFocus As Boolean
