@@ -273,14 +273,14 @@ Partial Public Class ProfileProperty
                             strDestPath = patheArray(0).ToString
                         End If
                     End If
-                    Dim strCBPath As ArrayList
-                    strCBPath = New ArrayList
-                    strCBPath = arrAlfl
+                    Dim arrCBPath As ArrayList
+                    arrCBPath = New ArrayList
+                    arrCBPath = arrAlfl
                     dsFile = New DataSet
                     dsFileDetails = New DataSet
                     dsFile = cutDS()
-                    For i As Int16 = 0 To strCBPath.Count - 1
-                        strFflid = strCBPath(i).ToString.Substring(strCBPath(i).ToString.LastIndexOf("\") + 1)
+                    For i As Int16 = 0 To arrCBPath.Count - 1
+                        strFflid = arrCBPath(i).ToString.Substring(arrCBPath(i).ToString.LastIndexOf("\") + 1)
                         Dim strstatus As String = GetPath(strFflid.ToString.Substring(0, 10), "N").Split(">")(0)
                         If (strstatus <> "False") Then
                             Dim rwCut As DataRow
