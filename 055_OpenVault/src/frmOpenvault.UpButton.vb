@@ -39,7 +39,7 @@ Partial Public Class frmOpenvault
                 ' The parent's text and selected image are read before the focused node is
                 ' deleted, because they build the new location box entry.
                 Dim stPrntNode As String = trvDir.FocusedNode.ParentNode(0).ToString
-                Dim strMID_TYPE As Short = trvDir.FocusedNode.ParentNode.SelectImageIndex
+                Dim intMID_TYPE As Short = trvDir.FocusedNode.ParentNode.SelectImageIndex
                 Dim strPID As String = ""
                 Dim strFilterFLID As String = ""
                 If strMSTR_TYPE = "MWFD" Then
@@ -54,7 +54,7 @@ Partial Public Class frmOpenvault
                     ' 1 only while the box holds exactly two items; with fewer, RemoveAt throws
                     ' and the Catch below logs it.
                     imgcmbDir.Properties.Items.RemoveAt(1)
-                    imgcmbDir.Properties.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem(stPrntNode, stPrntNode, strMID_TYPE)})
+                    imgcmbDir.Properties.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem(stPrntNode, stPrntNode, intMID_TYPE)})
                     imgcmbDir.SelectedIndex = 1
                     blndra = True
                     ' strMSTR_TYPE now holds the parent's tag; only a parent that is itself a
@@ -77,7 +77,7 @@ Partial Public Class frmOpenvault
                     trvDir.SetFocusedNode(trvDir.FocusedNode.ParentNode)
                     trvDir.DeleteNode(nd)
                     imgcmbDir.Properties.Items.RemoveAt(1)
-                    imgcmbDir.Properties.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem(stPrntNode, stPrntNode, strMID_TYPE)})
+                    imgcmbDir.Properties.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem(stPrntNode, stPrntNode, intMID_TYPE)})
                     imgcmbDir.SelectedIndex = 1
                     FillMyWorkSpace()
                     'add for mywork space filters
@@ -88,7 +88,7 @@ Partial Public Class frmOpenvault
                     trvDir.SetFocusedNode(trvDir.FocusedNode.ParentNode)
                     trvDir.DeleteNode(nd)
                     imgcmbDir.Properties.Items.RemoveAt(1)
-                    imgcmbDir.Properties.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem(stPrntNode, stPrntNode, strMID_TYPE)})
+                    imgcmbDir.Properties.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem(stPrntNode, stPrntNode, intMID_TYPE)})
                     imgcmbDir.SelectedIndex = 1
                     FillMyWorkSpace()
                     'add for mywork space filters
@@ -98,7 +98,7 @@ Partial Public Class frmOpenvault
                     trvDir.SetFocusedNode(trvDir.FocusedNode.ParentNode)
                     trvDir.DeleteNode(nd)
                     imgcmbDir.Properties.Items.RemoveAt(1)
-                    imgcmbDir.Properties.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem(stPrntNode, stPrntNode, strMID_TYPE)})
+                    imgcmbDir.Properties.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem(stPrntNode, stPrntNode, intMID_TYPE)})
                     imgcmbDir.SelectedIndex = 1
                     FillMyWorkSpace()
                     'add for mywork space filters
@@ -110,7 +110,7 @@ Partial Public Class frmOpenvault
                     trvDir.SetFocusedNode(trvDir.FocusedNode.ParentNode)
                     trvDir.DeleteNode(nd)
                     imgcmbDir.Properties.Items.RemoveAt(1)
-                    imgcmbDir.Properties.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem(stPrntNode, stPrntNode, strMID_TYPE)})
+                    imgcmbDir.Properties.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem(stPrntNode, stPrntNode, intMID_TYPE)})
                     imgcmbDir.SelectedIndex = 1
                     blndra = True
                     FillRecentDocument(strMSTR_TYPE, stPrntNode)
@@ -123,7 +123,7 @@ Partial Public Class frmOpenvault
                     trvDir.SetFocusedNode(trvDir.FocusedNode.ParentNode)
                     trvDir.DeleteNode(nd)
                     imgcmbDir.Properties.Items.RemoveAt(1)
-                    imgcmbDir.Properties.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem(stPrntNode, stPrntNode, strMID_TYPE)})
+                    imgcmbDir.Properties.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem(stPrntNode, stPrntNode, intMID_TYPE)})
                     imgcmbDir.SelectedIndex = 1
                     blndra = True
                     FillRecentDocument(strMSTR_TYPE, stPrntNode)
@@ -136,7 +136,7 @@ Partial Public Class frmOpenvault
                     trvDir.SetFocusedNode(trvDir.FocusedNode.ParentNode)
                     trvDir.DeleteNode(nd)
                     imgcmbDir.Properties.Items.RemoveAt(1)
-                    imgcmbDir.Properties.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem(stPrntNode, stPrntNode, strMID_TYPE)})
+                    imgcmbDir.Properties.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem(stPrntNode, stPrntNode, intMID_TYPE)})
                     imgcmbDir.SelectedIndex = 1
                     blndra = True
                     FillRecentDocument(strMSTR_TYPE, stPrntNode)
