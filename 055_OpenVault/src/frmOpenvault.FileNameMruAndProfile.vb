@@ -36,7 +36,7 @@ Partial Public Class frmOpenvault
     Private Sub MruFilename_Validating(sender As Object, e As CancelEventArgs) Handles MruFilename.Validating
         Try
             ' The typed name is recorded only when IntCallFrom is 0.
-            If IntCallFrom = 0 Then
+            If IntCallFrom = modOpenvault.OpenVaultCallFrom.Client Then
                 Update_Dtfilename(MruFilename)
             End If
         Catch ex As Exception

@@ -152,7 +152,7 @@ Partial Public Class frmOpenvault
                         Dim dsSearch As DataSet
                         Dim drSearch As DataRow
                         Dim strSize, strFolderId As String
-                        If modOpenvault.IntCallFrom = 0 Then
+                        If modOpenvault.IntCallFrom = modOpenvault.OpenVaultCallFrom.Client Then
                             ' The recent-folder table is refreshed only when IntCallFrom is 0.
                             Update_DtFolderSearch(mruSrchFldr)
                         End If

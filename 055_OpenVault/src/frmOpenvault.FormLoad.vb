@@ -34,7 +34,7 @@ Partial Public Class frmOpenvault
 
             ' Client modes, including a call value of 0, read the skin from the current-user hive.
             ' Server modes read it from the local-machine hive.
-            If IntCallFrom = 0 OrElse IntCallFrom = OpenVaultCallFrom.Retention_Client Then
+            If IntCallFrom = modOpenvault.OpenVaultCallFrom.Client OrElse IntCallFrom = OpenVaultCallFrom.Retention_Client Then
                 Using regKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Melranex\DVSB", False)
                     SkinSettings(Me, regKey.GetValue("Skin"))
                 End Using
@@ -45,7 +45,7 @@ Partial Public Class frmOpenvault
             End If
 
             ' Saved folder search and file name defaults are loaded only when the call value is 0.
-            If IntCallFrom = 0 Then
+            If IntCallFrom = modOpenvault.OpenVaultCallFrom.Client Then
                 FolderSearch = objUserDefaults.GetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.ModifiedFolderSearch, Nothing)
                 strfilename_mru = objUserDefaults.GetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.ModifiedFilenameWithPath, Nothing)
                 createdtfoldersearch()

@@ -555,7 +555,7 @@ Partial Public Class frmOpenvault
     Private Sub MruFilename_GotFocus(sender As Object, e As EventArgs) Handles MruFilename.GotFocus
         Try
             ' The MRU list is loaded from user setting 46 only when IntCallFrom is 0.
-            If CInt(IntCallFrom) = 0 Then
+            If IntCallFrom = modOpenvault.OpenVaultCallFrom.Client Then
 
                 strfilename_mru = objUserDefaults.GetTagCodeValue(UserSettings.UserProperty.FileNameMRU, Nothing)
                 Fill_DtFileName()
