@@ -326,11 +326,11 @@ Partial Public Class frmImport
 
     ''' <summary>
     ''' listarr is a flat list: each entry without a leading "\\" is a group, followed by its "\\"
-    ''' members. With blnar True, only the groups are listed. Otherwise, the members of the group
+    ''' members. With blnGroupsOnly True, only the groups are listed. Otherwise, the members of the group
     ''' named by the selected item, or by the focused node, are listed. Example: {"WG", "\\PC1",
     ''' "\\PC2", "HOME", "\\PC3"} with str "WG" gives PC1 and PC2.
     ''' </summary>
-    Private Sub micronet(ByVal listarr As ArrayList, ByVal blnar As Boolean)
+    Private Sub FillNetworkList(ByVal listarr As ArrayList, ByVal blnGroupsOnly As Boolean)
         Try
             Dim str, strn As String
             If FileListView.SelectedItems.Count > 0 Then
@@ -349,7 +349,7 @@ Partial Public Class frmImport
             WaitCursor()
             ' Short counters overflow past 32767 entries, ending in the Catch.
             For i As Short = 0 To (listarr.Count - 1)
-                If blnar = True Then
+                If blnGroupsOnly = True Then
                     If Not listarr(i).ToString.StartsWith("\\") Then
                         nodInSubString = New System.Windows.Forms.ListViewItem(listarr(i).ToString)
                         nodInSubString.Tag = "MWN"
@@ -543,14 +543,14 @@ Partial Public Class frmImport
                     ' The network root lists the groups. Any other "MWN" node lists the members of
                     ' its group from gridList.
                     If trvDir.FocusedNode.GetDisplayText(0) <> My.Resources.Windows_Network Then
-                        micronet(gridList, False)
+                        FillNetworkList(gridList, False)
                         trvDir.DeleteNode(node)
                         _iconIndex = GetIconIDX("MN", "")
                         setimage(trvDir.FocusedNode.GetDisplayText(0), _iconIndex)
                     Else
                         btnNew.Enabled = False
                         btnUp.Enabled = True
-                        micronet(gridList, True)
+                        FillNetworkList(gridList, True)
                         trvDir.DeleteNode(node)
                         _iconIndex = GetIconIDX("MN", "")
                         setimage(My.Resources.Windows_Network, _iconIndex)

@@ -138,7 +138,7 @@ Partial Public Class frmImport
                             Node1 = trvDir.FocusedNode
                             ' Reuses gridList as last filled; only the branch below enumerates the
                             ' network again.
-                            micronet(gridList, False)
+                            FillNetworkList(gridList, False)
                         Else
                             btnNew.Enabled = False
                             btnUp.Enabled = True
@@ -152,7 +152,7 @@ Partial Public Class frmImport
                             Dim netWork As New clsEntireNetwork(True)
                             gridList = New ArrayList()
                             gridList = netWork.EntireNetwork(My.Resources.Windows_Network)
-                            micronet(gridList, True)
+                            FillNetworkList(gridList, True)
                         End If
                     Case Else
                         btnNew.Enabled = True

@@ -421,7 +421,7 @@ Partial Public Class frmImport
                     If trvDir.FocusedNode.GetDisplayText(0) = My.Resources.Windows_Network Then
                         btnNew.Enabled = False
                         btnUp.Enabled = True
-                        micronet(gridList, True)
+                        FillNetworkList(gridList, True)
                         setimage(My.Resources.Windows_Network, 16)
                         If trvDir.FocusedNode.HasChildren = True Then
                             If trvDir.FocusedNode.Nodes.Count > 0 Then
@@ -429,7 +429,7 @@ Partial Public Class frmImport
                             End If
                         End If
                     Else
-                        micronet(gridList, False)
+                        FillNetworkList(gridList, False)
                         setimage(trvDir.FocusedNode.GetDisplayText(0), 16)
                         If trvDir.FocusedNode.HasChildren = True Then
                             If trvDir.FocusedNode.Nodes.Count > 0 Then
