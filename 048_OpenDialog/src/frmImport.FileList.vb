@@ -50,7 +50,7 @@ Partial Public Class frmImport
         trvDir.Visible = False
     End Sub
 
-    Private Sub lvdrfl_SelectedIndexChanged(sender As Object, e As EventArgs) Handles FileListView.SelectedIndexChanged
+    Private Sub FileListView_SelectedIndexChanged(sender As Object, e As EventArgs) Handles FileListView.SelectedIndexChanged
         trvDir.Visible = False
     End Sub
 
@@ -85,7 +85,7 @@ Partial Public Class frmImport
         End Try
     End Sub
 
-    Private Sub lvdrfl_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FileListView.Click
+    Private Sub FileListView_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FileListView.Click
         Try
             trvDir.Visible = False
             If (FileListView.SelectedItems.Count > 0) Then
@@ -104,7 +104,7 @@ Partial Public Class frmImport
         End Try
     End Sub
 
-    Private Sub lvdrfl_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles FileListView.DoubleClick
+    Private Sub FileListView_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles FileListView.DoubleClick
         Try
             ' SetFolders replaces the list, so the stored selection indexes no longer apply and
             ' are reset.
@@ -120,7 +120,7 @@ Partial Public Class frmImport
         End Try
     End Sub
 
-    Private Sub lvdrfl_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles FileListView.MouseUp
+    Private Sub FileListView_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles FileListView.MouseUp
         Try
             If FileListView.Items.Count = 0 Then
                 Exit Sub
@@ -288,7 +288,7 @@ Partial Public Class frmImport
         End Try
     End Sub
 
-    Private Sub lvdrfl_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles FileListView.ColumnClick
+    Private Sub FileListView_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles FileListView.ColumnClick
         Dim clickedCol As ColumnHeader = Me.FileListView.Columns(e.Column)
         Dim newSortingOrder As System.Windows.Forms.SortOrder
 

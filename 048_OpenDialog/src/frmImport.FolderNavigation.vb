@@ -318,7 +318,7 @@ exit1:      Try
         End Try
     End Sub
 
-    Private Sub lvdrfl_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FileListView.Enter
+    Private Sub FileListView_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FileListView.Enter
         trvDir.Visible = False
     End Sub
 
@@ -465,7 +465,7 @@ exit1:      Try
         iconCombo.Items.Clear()
     End Sub
 
-    Private Sub lvdrfl_KeyUp(sender As Object, e As KeyEventArgs) Handles FileListView.KeyUp
+    Private Sub FileListView_KeyUp(sender As Object, e As KeyEventArgs) Handles FileListView.KeyUp
         Try
             blnCtrlKeyPresed = False
             ' Arrow keys clear the highlight and drop the multi-selection. This is skipped for an

@@ -79,7 +79,7 @@ Partial Public Class frmImport
         End Try
     End Sub
 
-    Private Sub lvdrfl_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles FileListView.MouseDown
+    Private Sub FileListView_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles FileListView.MouseDown
         Try
             If FileListView.GetItemAt(e.X, e.Y) IsNot Nothing Then
                 ' A drive root such as "C:\" has nothing after its last backslash, so it never

@@ -23,7 +23,7 @@ Partial Public Class frmImport
     ''' Finishes naming the folder item that btnNew_Click added last, and creates the directory on
     ''' disk. The loops stop at Count - 2 so the new item is not compared with itself.
     ''' </summary>
-    Private Sub lvdrfl_AfterLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.LabelEditEventArgs) Handles FileListView.AfterLabelEdit
+    Private Sub FileListView_AfterLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.LabelEditEventArgs) Handles FileListView.AfterLabelEdit
 
         Try
 
@@ -160,7 +160,7 @@ Partial Public Class frmImport
 
     ''' <summary>
     ''' Appends a placeholder folder item and opens its label for editing. The directory itself is
-    ''' created in lvdrfl_AfterLabelEdit.
+    ''' created in FileListView_AfterLabelEdit.
     ''' </summary>
     Private Sub btnNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNew.Click
 
@@ -332,7 +332,7 @@ Partial Public Class frmImport
     ''' Remembers the selected indexes and paints those items silver so the selection stays visible
     ''' while the list has no focus. SetDefaultColor reverses this.
     ''' </summary>
-    Private Sub lvdrfl_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FileListView.LostFocus
+    Private Sub FileListView_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FileListView.LostFocus
 
         Dim intcount As Integer
 
@@ -369,7 +369,7 @@ Partial Public Class frmImport
     End Sub
 
     ''' <summary>
-    ''' Clears the silver highlight and selection set by lvdrfl_LostFocus. With a single item, the
+    ''' Clears the silver highlight and selection set by FileListView_LostFocus. With a single item, the
     ''' current selection is used instead of the remembered indexes. Errors here are shown but not
     ''' logged.
     ''' </summary>
@@ -445,7 +445,7 @@ Partial Public Class frmImport
 
     End Sub
 
-    Private Sub lvdrfl_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles FileListView.KeyDown
+    Private Sub FileListView_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles FileListView.KeyDown
 
         Try
 
