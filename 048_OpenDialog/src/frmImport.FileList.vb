@@ -11,7 +11,7 @@ Imports System.Windows.Forms
 Partial Public Class frmImport
     Inherits DevExpress.XtraEditors.XtraForm
 
-    Private Sub imgcmbDir_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DirectoryImageComboBox.KeyUp
+    Private Sub DirectoryImageComboBox_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DirectoryImageComboBox.KeyUp
         Try
             ' Up, Down and Space open the tree as a drop-down under the combo, fully expanded.
             ' Escape closes it.

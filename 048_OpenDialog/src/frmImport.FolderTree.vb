@@ -538,7 +538,7 @@ Partial Public Class frmImport
             If show_error = True Then MessageBox.Show(ex.ToString)
         End Try
     End Sub
-    Private Sub imgcmbDir_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DirectoryImageComboBox.Click
+    Private Sub DirectoryImageComboBox_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DirectoryImageComboBox.Click
         Try
             ' Each click toggles the tree's visibility and expands all nodes.
             If trvDir.Visible = False Then
