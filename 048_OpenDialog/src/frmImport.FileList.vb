@@ -368,7 +368,7 @@ Partial Public Class frmImport
                             Else
                                 ' The display text drops the leading "\\" and the tag keeps the
                                 ' full name, e.g. "\\PC1" shows as "PC1".
-                                strn = (listarr(j).ToString.Substring(2)).ToString
+                                strn = listarr(j).ToString.Substring(2)
                                 nodInSubString = New System.Windows.Forms.ListViewItem(strn)
                                 nodInSubString.Tag = listarr(j).ToString
                                 nodInSubString.SubItems.Add("")
