@@ -33,7 +33,7 @@ Partial Public Class Search : Implements ISearch, IDisposable
                 Select Case CONDFLG
                     Case 0
                         For intnIndex = 0 To arValues.Length - 1
-                            If arValues(intnIndex).ToString() = "*.*" Or arValues(intnIndex).ToString() = "*" Then
+                            If arValues(intnIndex) = "*.*" Or arValues(intnIndex) = "*" Then
                                 If strSearchQuery = "" Then
                                     strSearchQuery = "%"
                                 Else
@@ -72,12 +72,12 @@ Partial Public Class Search : Implements ISearch, IDisposable
 
                             If SCONT = "Y" Then
                                 If strContentSearch = "" Then
-                                    If CType(arrValues(intnIndex), String).StartsWith("*") Then
-                                        If arrValues(intnIndex).ToString() <> "*.*" Then
+                                    If arrValues(intnIndex).StartsWith("*") Then
+                                        If arrValues(intnIndex) <> "*.*" Then
                                             Dim arrParamName As New ArrayList
                                             arrParamName.Add("STRSEARCH")
                                             Dim arrParamValue As New ArrayList
-                                            arrParamValue.Add(CType(arrValues(intnIndex), String).Replace("*", "%"))
+                                            arrParamValue.Add(arrValues(intnIndex).Replace("*", "%"))
 
                                             Dim drowDatarow As DataRow
                                             For Each drowDatarow In objDB.storeProcedureDataTable("RETURN_FULLTEXTDATA", arrParamName, arrParamValue, Nothing).Rows
@@ -92,12 +92,12 @@ Partial Public Class Search : Implements ISearch, IDisposable
                                         strContentSearch = """" & arrValues(intnIndex) & "*" & """"
                                     End If
                                 Else
-                                    If CType(arrValues(intnIndex), String).StartsWith("*") Then
-                                        If arrValues(intnIndex).ToString() <> "*.*" Then
+                                    If arrValues(intnIndex).StartsWith("*") Then
+                                        If arrValues(intnIndex) <> "*.*" Then
                                             Dim arrParamName As New ArrayList
                                             arrParamName.Add("STRSEARCH")
                                             Dim arrParamValue As New ArrayList
-                                            arrParamValue.Add(CType(arrValues(intnIndex), String).Replace("*", "%"))
+                                            arrParamValue.Add(arrValues(intnIndex).Replace("*", "%"))
 
                                             Dim drowDatarow As DataRow
                                             For Each drowDatarow In objDB.storeProcedureDataTable("RETURN_FULLTEXTDATA", arrParamName, arrParamValue, Nothing).Rows
@@ -116,14 +116,14 @@ Partial Public Class Search : Implements ISearch, IDisposable
                         Next
 
                     Case 1
-                        If (SEARCHTEXT.Trim.ToString = "") Then
+                        If (SEARCHTEXT.Trim = "") Then
                             If strSearchQuery = "" Then
                                 strSearchQuery = "%"
                                 strContentSearch = """*"""
                             End If
                         Else
                             For intnIndex = 0 To arValues.Length - 1
-                                If arValues(intnIndex).ToString() = "*.*" Or arValues(intnIndex).ToString() = "*" Then
+                                If arValues(intnIndex) = "*.*" Or arValues(intnIndex) = "*" Then
                                     If strSearchQuery = "" Then
                                         strSearchQuery = "%"
                                     Else
