@@ -30,9 +30,7 @@ Public Class Profile
 
     Public Function GetAllProfiles() As DataTable
         Try
-            Dim dt As New DataTable
-            dt = objDB.cmdDataTable("SELECT PROFILEID,PROFILENAME FROM PROFILE ORDER BY PROFILENAME ASC")
-            Return dt
+            Return objDB.cmdDataTable("SELECT PROFILEID,PROFILENAME FROM PROFILE ORDER BY PROFILENAME ASC")
         Catch ex As Exception
             WriteLogError(LogLocation.Client, ex)
             Return Nothing
@@ -40,9 +38,7 @@ Public Class Profile
     End Function
     Public Function GetAllIndexes() As DataTable
         Try
-            Dim dt As New DataTable
-            dt = objDB.cmdDataTable("SELECT PROPERTYID,PROPERTYNAME,DATATYPE FROM PROPERTIES ORDER BY PROPERTYNAME ASC")
-            Return dt
+            Return objDB.cmdDataTable("SELECT PROPERTYID,PROPERTYNAME,DATATYPE FROM PROPERTIES ORDER BY PROPERTYNAME ASC")
         Catch ex As Exception
             WriteLogError(LogLocation.Client, ex)
             Return Nothing
@@ -50,10 +46,8 @@ Public Class Profile
     End Function
     Public Function GetAllIndexesByProfileID(ByVal strProfileId As String) As DataTable
         Try
-            Dim dt As New DataTable
             ' The ID is wrapped in quotes here, and QuoteIdList strips them again before escaping.
-            dt = objDB.cmdDataTable("SELECT PR.PROPERTYNAME,PR.PROPERTYID FROM PROPERTIES PR, PROFILEPROPERTIES PP WHERE PP.PROFILEID IN (" & QuoteIdList("'" & strProfileId & "'") & ") AND PP.PROPERTYID = PR.PROPERTYID ORDER BY PR.PROPERTYNAME")
-            Return dt
+            Return objDB.cmdDataTable("SELECT PR.PROPERTYNAME,PR.PROPERTYID FROM PROPERTIES PR, PROFILEPROPERTIES PP WHERE PP.PROFILEID IN (" & QuoteIdList("'" & strProfileId & "'") & ") AND PP.PROPERTYID = PR.PROPERTYID ORDER BY PR.PROPERTYNAME")
         Catch ex As Exception
             WriteLogError(LogLocation.Client, ex)
             Return Nothing
@@ -61,9 +55,7 @@ Public Class Profile
     End Function
     Public Function GetAllDateIndexesByProfileID(ByVal strProfileId As String) As DataTable
         Try
-            Dim dt As New DataTable
-            dt = objDB.cmdDataTable("SELECT PR.PROPERTYNAME,PR.PROPERTYID FROM PROPERTIES PR INNER JOIN PROFILEPROPERTIES PP  ON PP.PROPERTYID = PR.PROPERTYID WHERE PP.PROFILEID='" & Replace(strProfileId, "'", "''") & "' AND DATATYPE='Date' ORDER BY PROPERTYNAME ASC")
-            Return dt
+            Return objDB.cmdDataTable("SELECT PR.PROPERTYNAME,PR.PROPERTYID FROM PROPERTIES PR INNER JOIN PROFILEPROPERTIES PP  ON PP.PROPERTYID = PR.PROPERTYID WHERE PP.PROFILEID='" & Replace(strProfileId, "'", "''") & "' AND DATATYPE='Date' ORDER BY PROPERTYNAME ASC")
         Catch ex As Exception
             WriteLogError(LogLocation.Client, ex)
             Return Nothing
@@ -71,12 +63,10 @@ Public Class Profile
     End Function
     Public Function GetCommonStaticIndexesByProfiles(ByVal strProfileIds As String, ByVal ProfileCount As Short) As DataTable
         Try
-            Dim dt As New DataTable
             ' ProfileCount must equal the number of distinct IDs in strProfileIds. For "A,B" with
             ' 2, only Static indexes linked to both profiles are returned; a larger count returns
             ' none.
-            dt = objDB.cmdDataTable("SELECT PR.PROPERTYNAME,PR.PROPERTYID FROM PROFILEPROPERTIES PP INNER JOIN PROPERTIES PR  ON PP.PROPERTYID = PR.PROPERTYID WHERE PP.PROFILEID IN (" & QuoteIdList(strProfileIds) & ") AND DATATYPE='Static' GROUP BY PR.PROPERTYID, PR.PROPERTYNAME HAVING COUNT(DISTINCT PP.PROFILEID) =" & ProfileCount & " ORDER BY PR.PROPERTYNAME ASC")
-            Return dt
+            Return objDB.cmdDataTable("SELECT PR.PROPERTYNAME,PR.PROPERTYID FROM PROFILEPROPERTIES PP INNER JOIN PROPERTIES PR  ON PP.PROPERTYID = PR.PROPERTYID WHERE PP.PROFILEID IN (" & QuoteIdList(strProfileIds) & ") AND DATATYPE='Static' GROUP BY PR.PROPERTYID, PR.PROPERTYNAME HAVING COUNT(DISTINCT PP.PROFILEID) =" & ProfileCount & " ORDER BY PR.PROPERTYNAME ASC")
         Catch ex As Exception
             WriteLogError(LogLocation.Client, ex)
             Return Nothing
@@ -85,10 +75,8 @@ Public Class Profile
 
     Public Function GetStaticIndexValueByID(ByVal IndexID) As DataTable
         Try
-            Dim dt As New DataTable
             ' IndexID & "" turns Nothing into an empty string. Both columns carry the same value.
-            dt = objDB.cmdDataTable("SELECT PROPERTYVALUE P2,PROPERTYVALUE P1  FROM PROPERTYVALUE WHERE PROPERTYID ='" & Replace(CStr(IndexID & ""), "'", "''") & "' ORDER BY PROPERTYVALUE")
-            Return dt
+            Return objDB.cmdDataTable("SELECT PROPERTYVALUE P2,PROPERTYVALUE P1  FROM PROPERTYVALUE WHERE PROPERTYID ='" & Replace(CStr(IndexID & ""), "'", "''") & "' ORDER BY PROPERTYVALUE")
         Catch ex As Exception
             WriteLogError(LogLocation.Client, ex)
             Return Nothing
