@@ -21,11 +21,11 @@ Public Class frmUserInformation
     Private Sub frmUserInformation_Load(sender As Object, e As EventArgs) Handles Me.Load
         Try
             LoadApplicationIcon(Me)
-            Dim imagewindow As System.Security.Principal.WindowsIdentity = System.Security.Principal.WindowsIdentity.GetCurrent()
+            Dim currentIdentity As System.Security.Principal.WindowsIdentity = System.Security.Principal.WindowsIdentity.GetCurrent()
 
             ' The current identity comes as "DOMAIN\name", which the OK handler reduces to the
             ' name.
-            Me.txtUserName.Text = imagewindow.Name.ToString
+            Me.txtUserName.Text = currentIdentity.Name.ToString
             Me.txtUserName.DeselectAll()
             txtPassword.Select()
         Catch ex As Exception
