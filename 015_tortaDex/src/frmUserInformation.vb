@@ -25,7 +25,7 @@ Public Class frmUserInformation
 
             ' The current identity comes as "DOMAIN\name", which the OK handler reduces to the
             ' name.
-            Me.txtUserName.Text = currentIdentity.Name.ToString
+            Me.txtUserName.Text = currentIdentity.Name
             Me.txtUserName.DeselectAll()
             txtPassword.Select()
         Catch ex As Exception
