@@ -1246,9 +1246,9 @@ Public Class frmUpdateStatus
 
             WriteLogServer("Start reading Database script v" & version)
             Try
-                Dim A As New StreamReader(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(GetType(mainMod), "SQL" & version & ".sql"), System.Text.Encoding.Default, True)
-                strSQL = A.ReadToEnd
-                A.Close()
+                Dim scriptReader As New StreamReader(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(GetType(mainMod), "SQL" & version & ".sql"), System.Text.Encoding.Default, True)
+                strSQL = scriptReader.ReadToEnd
+                scriptReader.Close()
                 strSQL = System.Text.RegularExpressions.Regex.Replace(strSQL, "\bDVSB\b", DBName)
                 strSQL = strSQL.Replace("C:\XXX Data\DVFStream", strDBLocation)
             Catch ex As Exception
@@ -1271,26 +1271,26 @@ Public Class frmUpdateStatus
             Try
                 ''CREATING FUNCTION-STARTED-------------------------------------------------------------------------------------------------
                 WriteLogServer("Functions creation started")
-                Dim A1 As New StreamReader(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(GetType(mainMod), "DVSBFUN" & version & ".sql"))
-                strSQL = A1.ReadToEnd
-                A1.Close() : A1.Dispose()
+                Dim functionReader As New StreamReader(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(GetType(mainMod), "DVSBFUN" & version & ".sql"))
+                strSQL = functionReader.ReadToEnd
+                functionReader.Close() : functionReader.Dispose()
                 strSQL = System.Text.RegularExpressions.Regex.Replace(strSQL, "\bDVSB\b", DBName)
                 srv.ConnectionContext.ExecuteNonQuery(strSQL)
                 WriteLogServer("Functions created successfully")
                 ''CREATING FUNCTION-DONE-------------------------------------------------------------------------------------------------
                 ''CREATING Procedure-STARTED--------------------------------------------------------------------------------------------------------
                 WriteLogServer("Procedures creation started")
-                Dim A2 As New StreamReader(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(GetType(mainMod), "DVSBPROC" & version & ".sql"))
-                strSQL = A2.ReadToEnd
-                A2.Close() : A2.Dispose()
+                Dim procedureReader As New StreamReader(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(GetType(mainMod), "DVSBPROC" & version & ".sql"))
+                strSQL = procedureReader.ReadToEnd
+                procedureReader.Close() : procedureReader.Dispose()
                 strSQL = System.Text.RegularExpressions.Regex.Replace(strSQL, "\bDVSB\b", DBName)
                 srv.ConnectionContext.ExecuteNonQuery(strSQL)
                 WriteLogServer("Procedures created successfully")
                 ''Creating Melranex login-STARTED-------------------------------------------------------------------------------------------------
                 WriteLogServer("Melranex login creation started")
-                Dim A4 As New StreamReader(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(GetType(mainMod), "CREATEMELRANEXLOGIN.sql"))
-                strSQL = A4.ReadToEnd
-                A4.Close() : A4.Dispose()
+                Dim loginReader As New StreamReader(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(GetType(mainMod), "CREATEMELRANEXLOGIN.sql"))
+                strSQL = loginReader.ReadToEnd
+                loginReader.Close() : loginReader.Dispose()
                 strSQL = System.Text.RegularExpressions.Regex.Replace(strSQL, "\bDVSB\b", DBName)
                 strSQL = strSQL.Replace("<DEFAULT_LOGIN_PASSWORD>", saPwd)
                 srv.ConnectionContext.ExecuteNonQuery(strSQL)
