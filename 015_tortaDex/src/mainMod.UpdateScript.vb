@@ -930,7 +930,7 @@ Partial Module mainMod
                     WriteLogServer("START: Replacing DATABASE Key values")
                     Dim fmtLogMessage As String = "KeyName: {0}"
                     Dim cVal As String
-                    Dim cValono As String
+                    Dim cValDecrypted As String
                     Dim cValen As String
                     WriteLogServer(String.Format(fmtLogMessage, "SERVERSETTINGS-EFORMS"))
                     ' A result of "-1" skips this key.
@@ -939,9 +939,9 @@ Partial Module mainMod
                         ' Each stored secret is decrypted with OldDecrypt and written back with
                         ' EncryptString. When OldDecrypt returns Nothing, the stored value is left
                         ' unchanged.
-                        cValono = OldDecrypt(cVal)
-                        If cValono IsNot Nothing Then
-                            cValen = EncryptString(cValono)
+                        cValDecrypted = OldDecrypt(cVal)
+                        If cValDecrypted IsNot Nothing Then
+                            cValen = EncryptString(cValDecrypted)
                             cmd = New SqlCommand("UPDATE SERVERSETTINGS SET TAGVAL=@TAGVAL WHERE TAGNAME='EFORMS'", conn)
                             cmd.Parameters.AddWithValue("@TAGVAL", cValen)
                             cmd.ExecuteNonQuery()
@@ -954,9 +954,9 @@ Partial Module mainMod
                     WriteLogServer(String.Format(fmtLogMessage, "SERVERSETTINGS-SMTPPWD"))
                     cVal = cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='SMTPPWD'", False)
                     If cVal <> "-1" Then
-                        cValono = OldDecrypt(cVal)
-                        If cValono IsNot Nothing Then
-                            cValen = EncryptString(cValono)
+                        cValDecrypted = OldDecrypt(cVal)
+                        If cValDecrypted IsNot Nothing Then
+                            cValen = EncryptString(cValDecrypted)
                             cmd = New SqlCommand("UPDATE SERVERSETTINGS SET TAGVAL=@TAGVAL WHERE TAGNAME='SMTPPWD'", conn)
                             cmd.Parameters.AddWithValue("@TAGVAL", cValen)
                             cmd.ExecuteNonQuery()
@@ -968,9 +968,9 @@ Partial Module mainMod
                     WriteLogServer(String.Format(fmtLogMessage, "SERVERSETTINGS-APPCLIENTID"))
                     cVal = cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='APPCLIENTID'", False)
                     If cVal <> "-1" Then
-                        cValono = OldDecrypt(cVal)
-                        If cValono IsNot Nothing Then
-                            cValen = EncryptString(cValono)
+                        cValDecrypted = OldDecrypt(cVal)
+                        If cValDecrypted IsNot Nothing Then
+                            cValen = EncryptString(cValDecrypted)
                             cmd = New SqlCommand("UPDATE SERVERSETTINGS SET TAGVAL=@TAGVAL WHERE TAGNAME='APPCLIENTID'", conn)
                             cmd.Parameters.AddWithValue("@TAGVAL", cValen)
                             cmd.ExecuteNonQuery()
@@ -982,9 +982,9 @@ Partial Module mainMod
                     WriteLogServer(String.Format(fmtLogMessage, "SERVERSETTINGS-APPCLIENTPSWD"))
                     cVal = cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='APPCLIENTPSWD'", False)
                     If cVal <> "-1" Then
-                        cValono = OldDecrypt(cVal)
-                        If cValono IsNot Nothing Then
-                            cValen = EncryptString(cValono)
+                        cValDecrypted = OldDecrypt(cVal)
+                        If cValDecrypted IsNot Nothing Then
+                            cValen = EncryptString(cValDecrypted)
                             cmd = New SqlCommand("UPDATE SERVERSETTINGS SET TAGVAL=@TAGVAL WHERE TAGNAME='APPCLIENTPSWD'", conn)
                             cmd.Parameters.AddWithValue("@TAGVAL", cValen)
                             cmd.ExecuteNonQuery()
@@ -1000,9 +1000,9 @@ Partial Module mainMod
                         ' which has no side effect here because both are plain values.
                         cVal = IIf(IsDBNull(dtpswd.Rows(i)("PASSWORD")), "", dtpswd.Rows(i)("PASSWORD"))
                         If cVal <> "" Then
-                            cValono = OldDecrypt(cVal)
-                            If cValono IsNot Nothing Then
-                                cValen = EncryptString(cValono, GetCpuid())
+                            cValDecrypted = OldDecrypt(cVal)
+                            If cValDecrypted IsNot Nothing Then
+                                cValen = EncryptString(cValDecrypted, GetCpuid())
                                 cmd = New SqlCommand("UPDATE DSNCONNECTIONDATA SET PASSWORD = @PASSWORD WHERE DSNNAME=@DSNNAME", conn)
                                 cmd.Parameters.AddWithValue("@PASSWORD", cValen)
                                 cmd.Parameters.AddWithValue("@DSNNAME", dtpswd.Rows(i)("DSNNAME"))
@@ -1018,9 +1018,9 @@ Partial Module mainMod
                         WriteLogServer(String.Format(fmtLogMessage, "EMAILCAPTUREDETAIL-" & dtpswd.Rows(i)("CAPTUREDETAILID")))
                         cVal = IIf(IsDBNull(dtpswd.Rows(i)("USERPASSWORD")), "", dtpswd.Rows(i)("USERPASSWORD"))
                         If cVal <> "" Then
-                            cValono = OldDecrypt(cVal)
-                            If cValono IsNot Nothing Then
-                                cValen = EncryptString(cValono)
+                            cValDecrypted = OldDecrypt(cVal)
+                            If cValDecrypted IsNot Nothing Then
+                                cValen = EncryptString(cValDecrypted)
                                 cmd = New SqlCommand("UPDATE EMAILCAPTUREDETAIL SET USERPASSWORD = @PASSWORD WHERE CAPTUREDETAILID=@CAPTUREDETAILID", conn)
                                 cmd.Parameters.AddWithValue("@PASSWORD", cValen)
                                 cmd.Parameters.AddWithValue("@CAPTUREDETAILID", dtpswd.Rows(i)("CAPTUREDETAILID"))
@@ -1036,9 +1036,9 @@ Partial Module mainMod
                         WriteLogServer(String.Format(fmtLogMessage, "ADSETTINGS-ADPASSWORD"))
                         cVal = IIf(IsDBNull(dtpswd.Rows(i)("ADPASSWORD")), "", dtpswd.Rows(i)("ADPASSWORD"))
                         If cVal <> "" Then
-                            cValono = OldDecrypt(cVal)
-                            If cValono IsNot Nothing Then
-                                cValen = EncryptString(cValono)
+                            cValDecrypted = OldDecrypt(cVal)
+                            If cValDecrypted IsNot Nothing Then
+                                cValen = EncryptString(cValDecrypted)
                                 ' There is no WHERE clause, so every ADSETTINGS row receives the
                                 ' value read from the current row.
                                 cmd = New SqlCommand("UPDATE ADSETTINGS SET ADPASSWORD = @PASSWORD", conn)
@@ -1055,9 +1055,9 @@ Partial Module mainMod
                         WriteLogServer(String.Format(fmtLogMessage, "REQUEST_LINKS-" & dtpswd.Rows(i)("TOKENID")))
                         cVal = IIf(IsDBNull(dtpswd.Rows(i)("PASSWORD")), "", dtpswd.Rows(i)("PASSWORD"))
                         If cVal <> "" Then
-                            cValono = OldDecrypt(cVal)
-                            If cValono IsNot Nothing Then
-                                cValen = EncryptString(cValono)
+                            cValDecrypted = OldDecrypt(cVal)
+                            If cValDecrypted IsNot Nothing Then
+                                cValen = EncryptString(cValDecrypted)
                                 cmd = New SqlCommand("UPDATE REQUEST_LINKS SET PASSWORD = @PASSWORD WHERE TOKENID=@TOKENID", conn)
                                 cmd.Parameters.AddWithValue("@PASSWORD", cValen)
                                 cmd.Parameters.AddWithValue("@TOKENID", dtpswd.Rows(i)("TOKENID"))
@@ -1073,9 +1073,9 @@ Partial Module mainMod
                         WriteLogServer(String.Format(fmtLogMessage, "SHARE_LINKS-" & dtpswd.Rows(i)("TOKENID")))
                         cVal = IIf(IsDBNull(dtpswd.Rows(i)("PASSWORD")), "", dtpswd.Rows(i)("PASSWORD"))
                         If cVal <> "" Then
-                            cValono = OldDecrypt(cVal)
-                            If cValono IsNot Nothing Then
-                                cValen = EncryptString(cValono)
+                            cValDecrypted = OldDecrypt(cVal)
+                            If cValDecrypted IsNot Nothing Then
+                                cValen = EncryptString(cValDecrypted)
                                 cmd = New SqlCommand("UPDATE SHARE_LINKS SET PASSWORD = @PASSWORD WHERE TOKENID=@TOKENID", conn)
                                 cmd.Parameters.AddWithValue("@PASSWORD", cValen)
                                 cmd.Parameters.AddWithValue("@TOKENID", dtpswd.Rows(i)("TOKENID"))
@@ -1091,9 +1091,9 @@ Partial Module mainMod
                         WriteLogServer(String.Format(fmtLogMessage, "SIGNREQUEST_HISTORY-" & dtpswd.Rows(i)("TOKENID")))
                         cVal = IIf(IsDBNull(dtpswd.Rows(i)("PASSWORD")), "", dtpswd.Rows(i)("PASSWORD"))
                         If cVal <> "" Then
-                            cValono = OldDecrypt(cVal)
-                            If cValono IsNot Nothing Then
-                                cValen = EncryptString(cValono)
+                            cValDecrypted = OldDecrypt(cVal)
+                            If cValDecrypted IsNot Nothing Then
+                                cValen = EncryptString(cValDecrypted)
                                 cmd = New SqlCommand("UPDATE SIGNREQUEST_HISTORY SET PASSWORD = @PASSWORD WHERE TOKENID=@TOKENID", conn)
                                 cmd.Parameters.AddWithValue("@PASSWORD", cValen)
                                 cmd.Parameters.AddWithValue("@TOKENID", dtpswd.Rows(i)("TOKENID"))
@@ -1109,9 +1109,9 @@ Partial Module mainMod
                         WriteLogServer(String.Format(fmtLogMessage, "SIGNREQUEST_MASTER-" & dtpswd.Rows(i)("TOKENID")))
                         cVal = IIf(IsDBNull(dtpswd.Rows(i)("PASSWORD")), "", dtpswd.Rows(i)("PASSWORD"))
                         If cVal <> "" Then
-                            cValono = OldDecrypt(cVal)
-                            If cValono IsNot Nothing Then
-                                cValen = EncryptString(cValono)
+                            cValDecrypted = OldDecrypt(cVal)
+                            If cValDecrypted IsNot Nothing Then
+                                cValen = EncryptString(cValDecrypted)
                                 cmd = New SqlCommand("UPDATE SIGNREQUEST_MASTER SET PASSWORD = @PASSWORD WHERE TOKENID=@TOKENID", conn)
                                 cmd.Parameters.AddWithValue("@PASSWORD", cValen)
                                 cmd.Parameters.AddWithValue("@TOKENID", dtpswd.Rows(i)("TOKENID"))
@@ -1127,9 +1127,9 @@ Partial Module mainMod
                         WriteLogServer(String.Format(fmtLogMessage, "SIGNREQUEST_TEMPLATE-" & dtpswd.Rows(i)("TEMPLATEID")))
                         cVal = IIf(IsDBNull(dtpswd.Rows(i)("PASSWORD")), "", dtpswd.Rows(i)("PASSWORD"))
                         If cVal <> "" Then
-                            cValono = OldDecrypt(cVal)
-                            If cValono IsNot Nothing Then
-                                cValen = EncryptString(cValono)
+                            cValDecrypted = OldDecrypt(cVal)
+                            If cValDecrypted IsNot Nothing Then
+                                cValen = EncryptString(cValDecrypted)
                                 cmd = New SqlCommand("UPDATE SIGNREQUEST_TEMPLATE SET PASSWORD = @PASSWORD WHERE TEMPLATEID=@TEMPLATEID", conn)
                                 cmd.Parameters.AddWithValue("@PASSWORD", cValen)
                                 cmd.Parameters.AddWithValue("@TEMPLATEID", dtpswd.Rows(i)("TEMPLATEID"))
@@ -1145,9 +1145,9 @@ Partial Module mainMod
                         WriteLogServer(String.Format(fmtLogMessage, "EXTERNALUSER-" & dtpswd.Rows(i)("USERID")))
                         cVal = IIf(IsDBNull(dtpswd.Rows(i)("PASSWARD")), "", dtpswd.Rows(i)("PASSWARD"))
                         If cVal <> "" Then
-                            cValono = OldDecrypt(cVal)
-                            If cValono IsNot Nothing Then
-                                cValen = EncryptString(cValono)
+                            cValDecrypted = OldDecrypt(cVal)
+                            If cValDecrypted IsNot Nothing Then
+                                cValen = EncryptString(cValDecrypted)
                                 cmd = New SqlCommand("UPDATE EXTERNALUSER SET PASSWARD = @PASSWORD WHERE USERID=@USERID", conn)
                                 cmd.Parameters.AddWithValue("@PASSWORD", cValen)
                                 cmd.Parameters.AddWithValue("@USERID", dtpswd.Rows(i)("USERID"))
@@ -1165,9 +1165,9 @@ Partial Module mainMod
                         WriteLogServer(String.Format(fmtLogMessage, "USERMASTER-PASSWORD" & dtpswd.Rows(i)("USERID")))
                         cVal = IIf(IsDBNull(dtpswd.Rows(i)("PASSWARD")), "", dtpswd.Rows(i)("PASSWARD"))
                         If cVal <> "" Then
-                            cValono = OldDecrypt(cVal)
-                            If cValono IsNot Nothing Then
-                                cValen = EncryptString(cValono)
+                            cValDecrypted = OldDecrypt(cVal)
+                            If cValDecrypted IsNot Nothing Then
+                                cValen = EncryptString(cValDecrypted)
                                 cmd = New SqlCommand("UPDATE USERMASTER SET PASSWARD = @PASSWORD WHERE USERID=@USERID", conn)
                                 cmd.Parameters.AddWithValue("@PASSWORD", cValen)
                                 cmd.Parameters.AddWithValue("@USERID", dtpswd.Rows(i)("USERID"))
@@ -1181,9 +1181,9 @@ Partial Module mainMod
                         WriteLogServer(String.Format(fmtLogMessage, "USERMASTER-TWOFACODE" & dtpswd.Rows(i)("USERID")))
                         cVal = IIf(IsDBNull(dtpswd.Rows(i)("TWOFACODE")), "", dtpswd.Rows(i)("TWOFACODE"))
                         If cVal <> "" Then
-                            cValono = OldDecrypt(cVal)
-                            If cValono IsNot Nothing Then
-                                cValen = EncryptString(cValono)
+                            cValDecrypted = OldDecrypt(cVal)
+                            If cValDecrypted IsNot Nothing Then
+                                cValen = EncryptString(cValDecrypted)
                                 cmd = New SqlCommand("UPDATE USERMASTER SET TWOFACODE = @TWOFACODE WHERE USERID=@USERID", conn)
                                 cmd.Parameters.AddWithValue("@TWOFACODE", cValen)
                                 cmd.Parameters.AddWithValue("@USERID", dtpswd.Rows(i)("USERID"))
