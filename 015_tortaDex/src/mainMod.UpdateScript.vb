@@ -931,7 +931,7 @@ Partial Module mainMod
                     Dim fmtLogMessage As String = "KeyName: {0}"
                     Dim cVal As String
                     Dim cValDecrypted As String
-                    Dim cValen As String
+                    Dim cValEncrypted As String
                     WriteLogServer(String.Format(fmtLogMessage, "SERVERSETTINGS-EFORMS"))
                     ' A result of "-1" skips this key.
                     cVal = cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='EFORMS'", False)
@@ -941,9 +941,9 @@ Partial Module mainMod
                         ' unchanged.
                         cValDecrypted = OldDecrypt(cVal)
                         If cValDecrypted IsNot Nothing Then
-                            cValen = EncryptString(cValDecrypted)
+                            cValEncrypted = EncryptString(cValDecrypted)
                             cmd = New SqlCommand("UPDATE SERVERSETTINGS SET TAGVAL=@TAGVAL WHERE TAGNAME='EFORMS'", conn)
-                            cmd.Parameters.AddWithValue("@TAGVAL", cValen)
+                            cmd.Parameters.AddWithValue("@TAGVAL", cValEncrypted)
                             cmd.ExecuteNonQuery()
                             cmd.Dispose()
                             WriteLogServer("Done...")
@@ -956,9 +956,9 @@ Partial Module mainMod
                     If cVal <> "-1" Then
                         cValDecrypted = OldDecrypt(cVal)
                         If cValDecrypted IsNot Nothing Then
-                            cValen = EncryptString(cValDecrypted)
+                            cValEncrypted = EncryptString(cValDecrypted)
                             cmd = New SqlCommand("UPDATE SERVERSETTINGS SET TAGVAL=@TAGVAL WHERE TAGNAME='SMTPPWD'", conn)
-                            cmd.Parameters.AddWithValue("@TAGVAL", cValen)
+                            cmd.Parameters.AddWithValue("@TAGVAL", cValEncrypted)
                             cmd.ExecuteNonQuery()
                             cmd.Dispose()
                             WriteLogServer("Done...")
@@ -970,9 +970,9 @@ Partial Module mainMod
                     If cVal <> "-1" Then
                         cValDecrypted = OldDecrypt(cVal)
                         If cValDecrypted IsNot Nothing Then
-                            cValen = EncryptString(cValDecrypted)
+                            cValEncrypted = EncryptString(cValDecrypted)
                             cmd = New SqlCommand("UPDATE SERVERSETTINGS SET TAGVAL=@TAGVAL WHERE TAGNAME='APPCLIENTID'", conn)
-                            cmd.Parameters.AddWithValue("@TAGVAL", cValen)
+                            cmd.Parameters.AddWithValue("@TAGVAL", cValEncrypted)
                             cmd.ExecuteNonQuery()
                             cmd.Dispose()
                             WriteLogServer("Done...")
@@ -984,9 +984,9 @@ Partial Module mainMod
                     If cVal <> "-1" Then
                         cValDecrypted = OldDecrypt(cVal)
                         If cValDecrypted IsNot Nothing Then
-                            cValen = EncryptString(cValDecrypted)
+                            cValEncrypted = EncryptString(cValDecrypted)
                             cmd = New SqlCommand("UPDATE SERVERSETTINGS SET TAGVAL=@TAGVAL WHERE TAGNAME='APPCLIENTPSWD'", conn)
-                            cmd.Parameters.AddWithValue("@TAGVAL", cValen)
+                            cmd.Parameters.AddWithValue("@TAGVAL", cValEncrypted)
                             cmd.ExecuteNonQuery()
                             cmd.Dispose()
                             WriteLogServer("Done...")
@@ -1002,9 +1002,9 @@ Partial Module mainMod
                         If cVal <> "" Then
                             cValDecrypted = OldDecrypt(cVal)
                             If cValDecrypted IsNot Nothing Then
-                                cValen = EncryptString(cValDecrypted, GetCpuid())
+                                cValEncrypted = EncryptString(cValDecrypted, GetCpuid())
                                 cmd = New SqlCommand("UPDATE DSNCONNECTIONDATA SET PASSWORD = @PASSWORD WHERE DSNNAME=@DSNNAME", conn)
-                                cmd.Parameters.AddWithValue("@PASSWORD", cValen)
+                                cmd.Parameters.AddWithValue("@PASSWORD", cValEncrypted)
                                 cmd.Parameters.AddWithValue("@DSNNAME", dtpswd.Rows(i)("DSNNAME"))
                                 cmd.ExecuteNonQuery()
                                 cmd.Dispose()
@@ -1020,9 +1020,9 @@ Partial Module mainMod
                         If cVal <> "" Then
                             cValDecrypted = OldDecrypt(cVal)
                             If cValDecrypted IsNot Nothing Then
-                                cValen = EncryptString(cValDecrypted)
+                                cValEncrypted = EncryptString(cValDecrypted)
                                 cmd = New SqlCommand("UPDATE EMAILCAPTUREDETAIL SET USERPASSWORD = @PASSWORD WHERE CAPTUREDETAILID=@CAPTUREDETAILID", conn)
-                                cmd.Parameters.AddWithValue("@PASSWORD", cValen)
+                                cmd.Parameters.AddWithValue("@PASSWORD", cValEncrypted)
                                 cmd.Parameters.AddWithValue("@CAPTUREDETAILID", dtpswd.Rows(i)("CAPTUREDETAILID"))
                                 cmd.ExecuteNonQuery()
                                 cmd.Dispose()
@@ -1038,11 +1038,11 @@ Partial Module mainMod
                         If cVal <> "" Then
                             cValDecrypted = OldDecrypt(cVal)
                             If cValDecrypted IsNot Nothing Then
-                                cValen = EncryptString(cValDecrypted)
+                                cValEncrypted = EncryptString(cValDecrypted)
                                 ' There is no WHERE clause, so every ADSETTINGS row receives the
                                 ' value read from the current row.
                                 cmd = New SqlCommand("UPDATE ADSETTINGS SET ADPASSWORD = @PASSWORD", conn)
-                                cmd.Parameters.AddWithValue("@PASSWORD", cValen)
+                                cmd.Parameters.AddWithValue("@PASSWORD", cValEncrypted)
                                 cmd.ExecuteNonQuery()
                                 cmd.Dispose()
                                 WriteLogServer("Done...")
@@ -1057,9 +1057,9 @@ Partial Module mainMod
                         If cVal <> "" Then
                             cValDecrypted = OldDecrypt(cVal)
                             If cValDecrypted IsNot Nothing Then
-                                cValen = EncryptString(cValDecrypted)
+                                cValEncrypted = EncryptString(cValDecrypted)
                                 cmd = New SqlCommand("UPDATE REQUEST_LINKS SET PASSWORD = @PASSWORD WHERE TOKENID=@TOKENID", conn)
-                                cmd.Parameters.AddWithValue("@PASSWORD", cValen)
+                                cmd.Parameters.AddWithValue("@PASSWORD", cValEncrypted)
                                 cmd.Parameters.AddWithValue("@TOKENID", dtpswd.Rows(i)("TOKENID"))
                                 cmd.ExecuteNonQuery()
                                 cmd.Dispose()
@@ -1075,9 +1075,9 @@ Partial Module mainMod
                         If cVal <> "" Then
                             cValDecrypted = OldDecrypt(cVal)
                             If cValDecrypted IsNot Nothing Then
-                                cValen = EncryptString(cValDecrypted)
+                                cValEncrypted = EncryptString(cValDecrypted)
                                 cmd = New SqlCommand("UPDATE SHARE_LINKS SET PASSWORD = @PASSWORD WHERE TOKENID=@TOKENID", conn)
-                                cmd.Parameters.AddWithValue("@PASSWORD", cValen)
+                                cmd.Parameters.AddWithValue("@PASSWORD", cValEncrypted)
                                 cmd.Parameters.AddWithValue("@TOKENID", dtpswd.Rows(i)("TOKENID"))
                                 cmd.ExecuteNonQuery()
                                 cmd.Dispose()
@@ -1093,9 +1093,9 @@ Partial Module mainMod
                         If cVal <> "" Then
                             cValDecrypted = OldDecrypt(cVal)
                             If cValDecrypted IsNot Nothing Then
-                                cValen = EncryptString(cValDecrypted)
+                                cValEncrypted = EncryptString(cValDecrypted)
                                 cmd = New SqlCommand("UPDATE SIGNREQUEST_HISTORY SET PASSWORD = @PASSWORD WHERE TOKENID=@TOKENID", conn)
-                                cmd.Parameters.AddWithValue("@PASSWORD", cValen)
+                                cmd.Parameters.AddWithValue("@PASSWORD", cValEncrypted)
                                 cmd.Parameters.AddWithValue("@TOKENID", dtpswd.Rows(i)("TOKENID"))
                                 cmd.ExecuteNonQuery()
                                 cmd.Dispose()
@@ -1111,9 +1111,9 @@ Partial Module mainMod
                         If cVal <> "" Then
                             cValDecrypted = OldDecrypt(cVal)
                             If cValDecrypted IsNot Nothing Then
-                                cValen = EncryptString(cValDecrypted)
+                                cValEncrypted = EncryptString(cValDecrypted)
                                 cmd = New SqlCommand("UPDATE SIGNREQUEST_MASTER SET PASSWORD = @PASSWORD WHERE TOKENID=@TOKENID", conn)
-                                cmd.Parameters.AddWithValue("@PASSWORD", cValen)
+                                cmd.Parameters.AddWithValue("@PASSWORD", cValEncrypted)
                                 cmd.Parameters.AddWithValue("@TOKENID", dtpswd.Rows(i)("TOKENID"))
                                 cmd.ExecuteNonQuery()
                                 cmd.Dispose()
@@ -1129,9 +1129,9 @@ Partial Module mainMod
                         If cVal <> "" Then
                             cValDecrypted = OldDecrypt(cVal)
                             If cValDecrypted IsNot Nothing Then
-                                cValen = EncryptString(cValDecrypted)
+                                cValEncrypted = EncryptString(cValDecrypted)
                                 cmd = New SqlCommand("UPDATE SIGNREQUEST_TEMPLATE SET PASSWORD = @PASSWORD WHERE TEMPLATEID=@TEMPLATEID", conn)
-                                cmd.Parameters.AddWithValue("@PASSWORD", cValen)
+                                cmd.Parameters.AddWithValue("@PASSWORD", cValEncrypted)
                                 cmd.Parameters.AddWithValue("@TEMPLATEID", dtpswd.Rows(i)("TEMPLATEID"))
                                 cmd.ExecuteNonQuery()
                                 cmd.Dispose()
@@ -1147,9 +1147,9 @@ Partial Module mainMod
                         If cVal <> "" Then
                             cValDecrypted = OldDecrypt(cVal)
                             If cValDecrypted IsNot Nothing Then
-                                cValen = EncryptString(cValDecrypted)
+                                cValEncrypted = EncryptString(cValDecrypted)
                                 cmd = New SqlCommand("UPDATE EXTERNALUSER SET PASSWARD = @PASSWORD WHERE USERID=@USERID", conn)
-                                cmd.Parameters.AddWithValue("@PASSWORD", cValen)
+                                cmd.Parameters.AddWithValue("@PASSWORD", cValEncrypted)
                                 cmd.Parameters.AddWithValue("@USERID", dtpswd.Rows(i)("USERID"))
                                 cmd.ExecuteNonQuery()
                                 cmd.Dispose()
@@ -1167,9 +1167,9 @@ Partial Module mainMod
                         If cVal <> "" Then
                             cValDecrypted = OldDecrypt(cVal)
                             If cValDecrypted IsNot Nothing Then
-                                cValen = EncryptString(cValDecrypted)
+                                cValEncrypted = EncryptString(cValDecrypted)
                                 cmd = New SqlCommand("UPDATE USERMASTER SET PASSWARD = @PASSWORD WHERE USERID=@USERID", conn)
-                                cmd.Parameters.AddWithValue("@PASSWORD", cValen)
+                                cmd.Parameters.AddWithValue("@PASSWORD", cValEncrypted)
                                 cmd.Parameters.AddWithValue("@USERID", dtpswd.Rows(i)("USERID"))
                                 cmd.ExecuteNonQuery()
                                 cmd.Dispose()
@@ -1183,9 +1183,9 @@ Partial Module mainMod
                         If cVal <> "" Then
                             cValDecrypted = OldDecrypt(cVal)
                             If cValDecrypted IsNot Nothing Then
-                                cValen = EncryptString(cValDecrypted)
+                                cValEncrypted = EncryptString(cValDecrypted)
                                 cmd = New SqlCommand("UPDATE USERMASTER SET TWOFACODE = @TWOFACODE WHERE USERID=@USERID", conn)
-                                cmd.Parameters.AddWithValue("@TWOFACODE", cValen)
+                                cmd.Parameters.AddWithValue("@TWOFACODE", cValEncrypted)
                                 cmd.Parameters.AddWithValue("@USERID", dtpswd.Rows(i)("USERID"))
                                 cmd.ExecuteNonQuery()
                                 cmd.Dispose()
