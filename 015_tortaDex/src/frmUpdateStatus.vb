@@ -203,7 +203,7 @@ Public Class frmUpdateStatus
         Dim totalCnt As Integer
         Dim noofcuscompleted As Short = 500
 
-        Dim listInput As ArrayList
+        Dim listParamNames As ArrayList
         Dim listRecords As ArrayList
         Dim listSubset As ArrayList
         Dim listParameters As ArrayList
@@ -237,7 +237,7 @@ Public Class frmUpdateStatus
             dt.Columns("NAMEPATH").Caption = My.Resources.colNamePath
             DS.Tables.Add(dt)
 
-            listInput = New ArrayList()
+            listParamNames = New ArrayList()
             listRecords = New ArrayList()
             listSubset = New ArrayList()
             listBytes = New ArrayList()
@@ -277,9 +277,9 @@ Public Class frmUpdateStatus
 
             If fileID <> "" Then
                 If fileID.StartsWith("WF") = False Then
-                    listInput.Add("MODE") : listRecords.Add(1)
-                    listInput.Add("FILEID") : listRecords.Add(fileID)
-                    Dim dtFileCount As DataTable = storeProcedureDataTable("GET_FILEPOSITION", listInput, listRecords, Nothing)
+                    listParamNames.Add("MODE") : listRecords.Add(1)
+                    listParamNames.Add("FILEID") : listRecords.Add(fileID)
+                    Dim dtFileCount As DataTable = storeProcedureDataTable("GET_FILEPOSITION", listParamNames, listRecords, Nothing)
                     If dtFileCount.Rows.Count > 0 Then
                         posStart = dtFileCount.Rows(0).Item(0)
                     End If
@@ -300,21 +300,21 @@ Public Class frmUpdateStatus
                         ToNO = fcnt
                     End If
 
-                    listInput.Clear() : listRecords.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
-                    listInput.Add("MODE") : listRecords.Add(1)
-                    listInput.Add("FROMNO") : listRecords.Add(FromNO)
-                    listInput.Add("TONO") : listRecords.Add(ToNO)
+                    listParamNames.Clear() : listRecords.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
+                    listParamNames.Add("MODE") : listRecords.Add(1)
+                    listParamNames.Add("FROMNO") : listRecords.Add(FromNO)
+                    listParamNames.Add("TONO") : listRecords.Add(ToNO)
 
-                    Dim dt2 As DataTable = storeProcedureDataTable("GET_CONTAINERDATA", listInput, listRecords, Nothing)
+                    Dim dt2 As DataTable = storeProcedureDataTable("GET_CONTAINERDATA", listParamNames, listRecords, Nothing)
                     For i As Integer = 0 To dt2.Rows.Count - 1
                         Invoke(showDispaly, "3", True, posStart, totalCnt, dt2.Rows(i)("FILENAME").ToString)
-                        listInput.Clear() : listRecords.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
-                        listInput.Add("FILEID") : listRecords.Add(dt2.Rows(i)("FILEID").ToString)
+                        listParamNames.Clear() : listRecords.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
+                        listParamNames.Add("FILEID") : listRecords.Add(dt2.Rows(i)("FILEID").ToString)
                         listSubset.Add(1)
                         listParameters.Add(SqlDbType.Char)
                         listsize.Add(15)
 
-                        listInput.Add("DOCUMENT")
+                        listParamNames.Add("DOCUMENT")
                         Dim byteArray() As Byte
 
                         Try
@@ -370,18 +370,18 @@ Public Class frmUpdateStatus
                             bytesize = 0
                         End If
                         listsize.Add(bytesize)
-                        storeProcedureNonQuery("UPDATEFILESTREAM", listInput, listRecords, listSubset, listBytes, listParameters, listsize)
+                        storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listRecords, listSubset, listBytes, listParameters, listsize)
                         If dt2.Rows(i)("VERSIONS") > 1 Then
                             Dim dtFileVersion As DataTable = cmdDataTable("SELECT FILEID FROM FILEVERSION WHERE SUBSTRING(FILEID,1,10)='" & dt2.Rows(i)("FILEID").ToString & "'")
                             For verNo As Int16 = 0 To dtFileVersion.Rows.Count - 1
                                 Invoke(showDispaly, "3", True, posStart, totalCnt, dt2.Rows(i)("FILENAME").ToString)
-                                listInput.Clear() : listRecords.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
-                                listInput.Add("FILEID") : listRecords.Add(dtFileVersion.Rows(verNo)("FILEID").ToString)
+                                listParamNames.Clear() : listRecords.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
+                                listParamNames.Add("FILEID") : listRecords.Add(dtFileVersion.Rows(verNo)("FILEID").ToString)
                                 listSubset.Add(1)
                                 listParameters.Add(SqlDbType.Char)
                                 listsize.Add(15)
 
-                                listInput.Add("DOCUMENT")
+                                listParamNames.Add("DOCUMENT")
 
                                 Try
                                     If File.Exists(PhysicalDir & IO.Path.GetDirectoryName(dt2.Rows(i)("FILEPATH").ToString) & "\" & dtFileVersion.Rows(verNo)("FILEID").ToString & IO.Path.GetExtension(dt2.Rows(i)("FILENAME").ToString)) = True Then
@@ -436,7 +436,7 @@ Public Class frmUpdateStatus
                                     bytesize = 0
                                 End If
                                 listsize.Add(bytesize)
-                                storeProcedureNonQuery("UPDATEFILESTREAM", listInput, listRecords, listSubset, listBytes, listParameters, listsize)
+                                storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listRecords, listSubset, listBytes, listParameters, listsize)
                             Next
                             dtFileVersion.Dispose()
                         End If
@@ -455,9 +455,9 @@ Public Class frmUpdateStatus
 
             posStart = 0
             If Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("LastProcessedID").ToString() <> "WF" Then
-                listInput.Add("MODE") : listRecords.Add(2)
-                listInput.Add("FILEID") : listRecords.Add(fileID)
-                Dim dtFileCount As DataTable = storeProcedureDataTable("GET_FILEPOSITION", listInput, listRecords, Nothing)
+                listParamNames.Add("MODE") : listRecords.Add(2)
+                listParamNames.Add("FILEID") : listRecords.Add(fileID)
+                Dim dtFileCount As DataTable = storeProcedureDataTable("GET_FILEPOSITION", listParamNames, listRecords, Nothing)
                 If dtFileCount.Rows.Count > 0 Then
                     posStart = dtFileCount.Rows(0).Item(0)
                 End If
@@ -471,21 +471,21 @@ Public Class frmUpdateStatus
                 If ToNO > wfcnt Then
                     ToNO = wfcnt
                 End If
-                listInput.Clear() : listRecords.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
-                listInput.Add("MODE") : listRecords.Add(2)
-                listInput.Add("FROMNO") : listRecords.Add(FromNO)
-                listInput.Add("TONO") : listRecords.Add(ToNO)
-                Dim dt2 As DataTable = storeProcedureDataTable("GET_CONTAINERDATA", listInput, listRecords, Nothing)
+                listParamNames.Clear() : listRecords.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
+                listParamNames.Add("MODE") : listRecords.Add(2)
+                listParamNames.Add("FROMNO") : listRecords.Add(FromNO)
+                listParamNames.Add("TONO") : listRecords.Add(ToNO)
+                Dim dt2 As DataTable = storeProcedureDataTable("GET_CONTAINERDATA", listParamNames, listRecords, Nothing)
 
                 For i As Integer = 0 To dt2.Rows.Count - 1
                     Invoke(showDispaly, "3", True, posStart, totalCnt, IO.Path.GetFileName(dt2.Rows(i)("PHYSICALPATH").ToString))
 
-                    listInput.Clear() : listRecords.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
-                    listInput.Add("FILEID") : listRecords.Add(dt2.Rows(i)("FFID").ToString)
+                    listParamNames.Clear() : listRecords.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
+                    listParamNames.Add("FILEID") : listRecords.Add(dt2.Rows(i)("FFID").ToString)
                     listSubset.Add(1)
                     listParameters.Add(SqlDbType.Char)
                     listsize.Add(15)
-                    listInput.Add("DOCUMENT")
+                    listParamNames.Add("DOCUMENT")
                     Dim byteArray() As Byte
 
                     Try
@@ -529,7 +529,7 @@ Public Class frmUpdateStatus
                         bytesize = 0
                     End If
                     listsize.Add(bytesize)
-                    storeProcedureNonQuery("UPDATEFILESTREAM", listInput, listRecords, listSubset, listBytes, listParameters, listsize)
+                    storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listRecords, listSubset, listBytes, listParameters, listsize)
                     Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("LastProcessedID", dt2.Rows(i)("FFID").ToString)
                     posStart = posStart + 1
                     Invoke(showDispaly, "2", True, fcnt + posStart + 1, totalCnt, IO.Path.GetFileName(dt2.Rows(i)("PHYSICALPATH").ToString))
