@@ -204,7 +204,7 @@ Public Class frmUpdateStatus
         Dim noofcuscompleted As Short = 500
 
         Dim listParamNames As ArrayList
-        Dim listRecords As ArrayList
+        Dim listParamValues As ArrayList
         Dim listSubset As ArrayList
         Dim listParameters As ArrayList
         Dim listBytes As ArrayList
@@ -238,7 +238,7 @@ Public Class frmUpdateStatus
             DS.Tables.Add(dt)
 
             listParamNames = New ArrayList()
-            listRecords = New ArrayList()
+            listParamValues = New ArrayList()
             listSubset = New ArrayList()
             listBytes = New ArrayList()
             listParameters = New ArrayList()
@@ -277,9 +277,9 @@ Public Class frmUpdateStatus
 
             If fileID <> "" Then
                 If fileID.StartsWith("WF") = False Then
-                    listParamNames.Add("MODE") : listRecords.Add(1)
-                    listParamNames.Add("FILEID") : listRecords.Add(fileID)
-                    Dim dtFileCount As DataTable = storeProcedureDataTable("GET_FILEPOSITION", listParamNames, listRecords, Nothing)
+                    listParamNames.Add("MODE") : listParamValues.Add(1)
+                    listParamNames.Add("FILEID") : listParamValues.Add(fileID)
+                    Dim dtFileCount As DataTable = storeProcedureDataTable("GET_FILEPOSITION", listParamNames, listParamValues, Nothing)
                     If dtFileCount.Rows.Count > 0 Then
                         posStart = dtFileCount.Rows(0).Item(0)
                     End If
@@ -300,16 +300,16 @@ Public Class frmUpdateStatus
                         ToNO = fcnt
                     End If
 
-                    listParamNames.Clear() : listRecords.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
-                    listParamNames.Add("MODE") : listRecords.Add(1)
-                    listParamNames.Add("FROMNO") : listRecords.Add(FromNO)
-                    listParamNames.Add("TONO") : listRecords.Add(ToNO)
+                    listParamNames.Clear() : listParamValues.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
+                    listParamNames.Add("MODE") : listParamValues.Add(1)
+                    listParamNames.Add("FROMNO") : listParamValues.Add(FromNO)
+                    listParamNames.Add("TONO") : listParamValues.Add(ToNO)
 
-                    Dim dt2 As DataTable = storeProcedureDataTable("GET_CONTAINERDATA", listParamNames, listRecords, Nothing)
+                    Dim dt2 As DataTable = storeProcedureDataTable("GET_CONTAINERDATA", listParamNames, listParamValues, Nothing)
                     For i As Integer = 0 To dt2.Rows.Count - 1
                         Invoke(showDispaly, "3", True, posStart, totalCnt, dt2.Rows(i)("FILENAME").ToString)
-                        listParamNames.Clear() : listRecords.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
-                        listParamNames.Add("FILEID") : listRecords.Add(dt2.Rows(i)("FILEID").ToString)
+                        listParamNames.Clear() : listParamValues.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
+                        listParamNames.Add("FILEID") : listParamValues.Add(dt2.Rows(i)("FILEID").ToString)
                         listSubset.Add(1)
                         listParameters.Add(SqlDbType.Char)
                         listsize.Add(15)
@@ -320,10 +320,10 @@ Public Class frmUpdateStatus
                         Try
                             If File.Exists(PhysicalDir & dt2.Rows(i)("FILEPATH").ToString & IO.Path.GetExtension(dt2.Rows(i)("FILENAME").ToString)) = True Then
                                 byteArray = GetBytesFromFile(PhysicalDir & dt2.Rows(i)("FILEPATH").ToString & IO.Path.GetExtension(dt2.Rows(i)("FILENAME").ToString))
-                                listRecords.Add(byteArray)
+                                listParamValues.Add(byteArray)
                             Else
                                 byteArray = Nothing
-                                listRecords.Add(DBNull.Value)
+                                listParamValues.Add(DBNull.Value)
                             End If
                         Catch exMem As OutOfMemoryException
                             DR = DS.Tables(0).NewRow()
@@ -341,7 +341,7 @@ Public Class frmUpdateStatus
                             DS.Tables(0).Rows.Add(DR)
                             DS.Tables(0).WriteXml(PhysicalDir & "\ERROR.XML")
                             byteArray = Nothing
-                            listRecords.Add(DBNull.Value)
+                            listParamValues.Add(DBNull.Value)
                         Catch ex As Exception
                             DR = DS.Tables(0).NewRow()
                             DR("ID") = dt2.Rows(i)("FILEID").ToString
@@ -358,7 +358,7 @@ Public Class frmUpdateStatus
                             DS.Tables(0).Rows.Add(DR)
                             DS.Tables(0).WriteXml(PhysicalDir & "\ERROR.XML")
                             byteArray = Nothing
-                            listRecords.Add(DBNull.Value)
+                            listParamValues.Add(DBNull.Value)
                         End Try
 
                         listSubset.Add(1)
@@ -370,13 +370,13 @@ Public Class frmUpdateStatus
                             bytesize = 0
                         End If
                         listsize.Add(bytesize)
-                        storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listRecords, listSubset, listBytes, listParameters, listsize)
+                        storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listSubset, listBytes, listParameters, listsize)
                         If dt2.Rows(i)("VERSIONS") > 1 Then
                             Dim dtFileVersion As DataTable = cmdDataTable("SELECT FILEID FROM FILEVERSION WHERE SUBSTRING(FILEID,1,10)='" & dt2.Rows(i)("FILEID").ToString & "'")
                             For verNo As Int16 = 0 To dtFileVersion.Rows.Count - 1
                                 Invoke(showDispaly, "3", True, posStart, totalCnt, dt2.Rows(i)("FILENAME").ToString)
-                                listParamNames.Clear() : listRecords.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
-                                listParamNames.Add("FILEID") : listRecords.Add(dtFileVersion.Rows(verNo)("FILEID").ToString)
+                                listParamNames.Clear() : listParamValues.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
+                                listParamNames.Add("FILEID") : listParamValues.Add(dtFileVersion.Rows(verNo)("FILEID").ToString)
                                 listSubset.Add(1)
                                 listParameters.Add(SqlDbType.Char)
                                 listsize.Add(15)
@@ -386,10 +386,10 @@ Public Class frmUpdateStatus
                                 Try
                                     If File.Exists(PhysicalDir & IO.Path.GetDirectoryName(dt2.Rows(i)("FILEPATH").ToString) & "\" & dtFileVersion.Rows(verNo)("FILEID").ToString & IO.Path.GetExtension(dt2.Rows(i)("FILENAME").ToString)) = True Then
                                         byteArray = GetBytesFromFile(PhysicalDir & IO.Path.GetDirectoryName(dt2.Rows(i)("FILEPATH").ToString) & "\" & dtFileVersion.Rows(verNo)("FILEID").ToString & IO.Path.GetExtension(dt2.Rows(i)("FILENAME").ToString))
-                                        listRecords.Add(byteArray)
+                                        listParamValues.Add(byteArray)
                                     Else
                                         byteArray = Nothing
-                                        listRecords.Add(DBNull.Value)
+                                        listParamValues.Add(DBNull.Value)
                                     End If
                                 Catch exMem As OutOfMemoryException
                                     DR = DS.Tables(0).NewRow()
@@ -408,7 +408,7 @@ Public Class frmUpdateStatus
                                     DS.Tables(0).Rows.Add(DR)
                                     DS.Tables(0).WriteXml(PhysicalDir & "\ERROR.XML")
                                     byteArray = Nothing
-                                    listRecords.Add(DBNull.Value)
+                                    listParamValues.Add(DBNull.Value)
                                 Catch ex As Exception
                                     DR = DS.Tables(0).NewRow()
                                     DR("ID") = dtFileVersion.Rows(verNo)("FILEID").ToString
@@ -426,7 +426,7 @@ Public Class frmUpdateStatus
                                     DS.Tables(0).Rows.Add(DR)
                                     DS.Tables(0).WriteXml(PhysicalDir & "\ERROR.XML")
                                     byteArray = Nothing
-                                    listRecords.Add(DBNull.Value)
+                                    listParamValues.Add(DBNull.Value)
                                 End Try
                                 listSubset.Add(1)
                                 listParameters.Add(SqlDbType.VarBinary)
@@ -436,7 +436,7 @@ Public Class frmUpdateStatus
                                     bytesize = 0
                                 End If
                                 listsize.Add(bytesize)
-                                storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listRecords, listSubset, listBytes, listParameters, listsize)
+                                storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listSubset, listBytes, listParameters, listsize)
                             Next
                             dtFileVersion.Dispose()
                         End If
@@ -455,9 +455,9 @@ Public Class frmUpdateStatus
 
             posStart = 0
             If Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("LastProcessedID").ToString() <> "WF" Then
-                listParamNames.Add("MODE") : listRecords.Add(2)
-                listParamNames.Add("FILEID") : listRecords.Add(fileID)
-                Dim dtFileCount As DataTable = storeProcedureDataTable("GET_FILEPOSITION", listParamNames, listRecords, Nothing)
+                listParamNames.Add("MODE") : listParamValues.Add(2)
+                listParamNames.Add("FILEID") : listParamValues.Add(fileID)
+                Dim dtFileCount As DataTable = storeProcedureDataTable("GET_FILEPOSITION", listParamNames, listParamValues, Nothing)
                 If dtFileCount.Rows.Count > 0 Then
                     posStart = dtFileCount.Rows(0).Item(0)
                 End If
@@ -471,17 +471,17 @@ Public Class frmUpdateStatus
                 If ToNO > wfcnt Then
                     ToNO = wfcnt
                 End If
-                listParamNames.Clear() : listRecords.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
-                listParamNames.Add("MODE") : listRecords.Add(2)
-                listParamNames.Add("FROMNO") : listRecords.Add(FromNO)
-                listParamNames.Add("TONO") : listRecords.Add(ToNO)
-                Dim dt2 As DataTable = storeProcedureDataTable("GET_CONTAINERDATA", listParamNames, listRecords, Nothing)
+                listParamNames.Clear() : listParamValues.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
+                listParamNames.Add("MODE") : listParamValues.Add(2)
+                listParamNames.Add("FROMNO") : listParamValues.Add(FromNO)
+                listParamNames.Add("TONO") : listParamValues.Add(ToNO)
+                Dim dt2 As DataTable = storeProcedureDataTable("GET_CONTAINERDATA", listParamNames, listParamValues, Nothing)
 
                 For i As Integer = 0 To dt2.Rows.Count - 1
                     Invoke(showDispaly, "3", True, posStart, totalCnt, IO.Path.GetFileName(dt2.Rows(i)("PHYSICALPATH").ToString))
 
-                    listParamNames.Clear() : listRecords.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
-                    listParamNames.Add("FILEID") : listRecords.Add(dt2.Rows(i)("FFID").ToString)
+                    listParamNames.Clear() : listParamValues.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
+                    listParamNames.Add("FILEID") : listParamValues.Add(dt2.Rows(i)("FFID").ToString)
                     listSubset.Add(1)
                     listParameters.Add(SqlDbType.Char)
                     listsize.Add(15)
@@ -491,10 +491,10 @@ Public Class frmUpdateStatus
                     Try
                         If File.Exists(PhysicalDir & "WF\" & dt2.Rows(i)("PHYSICALPATH").ToString) = True Then
                             byteArray = GetBytesFromFile(PhysicalDir & "WF\" & dt2.Rows(i)("PHYSICALPATH").ToString)
-                            listRecords.Add(byteArray)
+                            listParamValues.Add(byteArray)
                         Else
                             byteArray = Nothing
-                            listRecords.Add(DBNull.Value)
+                            listParamValues.Add(DBNull.Value)
                         End If
                     Catch exMem As OutOfMemoryException
                         DR = DS.Tables(0).NewRow()
@@ -506,7 +506,7 @@ Public Class frmUpdateStatus
                         DS.Tables(0).Rows.Add(DR)
                         DS.Tables(0).WriteXml(PhysicalDir & "\ERROR.XML")
                         byteArray = Nothing
-                        listRecords.Add(DBNull.Value)
+                        listParamValues.Add(DBNull.Value)
                     Catch ex As Exception
                         DR = DS.Tables(0).NewRow()
                         DR("ID") = dt2.Rows(i)("FFID").ToString
@@ -517,7 +517,7 @@ Public Class frmUpdateStatus
                         DS.Tables(0).Rows.Add(DR)
                         DS.Tables(0).WriteXml(PhysicalDir & "\ERROR.XML")
                         byteArray = Nothing
-                        listRecords.Add(DBNull.Value)
+                        listParamValues.Add(DBNull.Value)
                     End Try
 
                     listSubset.Add(1)
@@ -529,7 +529,7 @@ Public Class frmUpdateStatus
                         bytesize = 0
                     End If
                     listsize.Add(bytesize)
-                    storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listRecords, listSubset, listBytes, listParameters, listsize)
+                    storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listSubset, listBytes, listParameters, listsize)
                     Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("LastProcessedID", dt2.Rows(i)("FFID").ToString)
                     posStart = posStart + 1
                     Invoke(showDispaly, "2", True, fcnt + posStart + 1, totalCnt, IO.Path.GetFileName(dt2.Rows(i)("PHYSICALPATH").ToString))
