@@ -205,7 +205,7 @@ Public Class frmUpdateStatus
 
         Dim listParamNames As ArrayList
         Dim listParamValues As ArrayList
-        Dim listSubset As ArrayList
+        Dim listDirections As ArrayList
         Dim listParameters As ArrayList
         Dim listBytes As ArrayList
         Dim listsize As ArrayList
@@ -239,7 +239,7 @@ Public Class frmUpdateStatus
 
             listParamNames = New ArrayList()
             listParamValues = New ArrayList()
-            listSubset = New ArrayList()
+            listDirections = New ArrayList()
             listBytes = New ArrayList()
             listParameters = New ArrayList()
             listsize = New ArrayList()
@@ -300,7 +300,7 @@ Public Class frmUpdateStatus
                         ToNO = fcnt
                     End If
 
-                    listParamNames.Clear() : listParamValues.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
+                    listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
                     listParamNames.Add("MODE") : listParamValues.Add(1)
                     listParamNames.Add("FROMNO") : listParamValues.Add(FromNO)
                     listParamNames.Add("TONO") : listParamValues.Add(ToNO)
@@ -308,9 +308,9 @@ Public Class frmUpdateStatus
                     Dim dt2 As DataTable = storeProcedureDataTable("GET_CONTAINERDATA", listParamNames, listParamValues, Nothing)
                     For i As Integer = 0 To dt2.Rows.Count - 1
                         Invoke(showDispaly, "3", True, posStart, totalCnt, dt2.Rows(i)("FILENAME").ToString)
-                        listParamNames.Clear() : listParamValues.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
+                        listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
                         listParamNames.Add("FILEID") : listParamValues.Add(dt2.Rows(i)("FILEID").ToString)
-                        listSubset.Add(1)
+                        listDirections.Add(1)
                         listParameters.Add(SqlDbType.Char)
                         listsize.Add(15)
 
@@ -361,7 +361,7 @@ Public Class frmUpdateStatus
                             listParamValues.Add(DBNull.Value)
                         End Try
 
-                        listSubset.Add(1)
+                        listDirections.Add(1)
                         listParameters.Add(SqlDbType.VarBinary)
                         Dim bytesize As Long
                         If byteArray IsNot Nothing Then
@@ -370,14 +370,14 @@ Public Class frmUpdateStatus
                             bytesize = 0
                         End If
                         listsize.Add(bytesize)
-                        storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listSubset, listBytes, listParameters, listsize)
+                        storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listDirections, listBytes, listParameters, listsize)
                         If dt2.Rows(i)("VERSIONS") > 1 Then
                             Dim dtFileVersion As DataTable = cmdDataTable("SELECT FILEID FROM FILEVERSION WHERE SUBSTRING(FILEID,1,10)='" & dt2.Rows(i)("FILEID").ToString & "'")
                             For verNo As Int16 = 0 To dtFileVersion.Rows.Count - 1
                                 Invoke(showDispaly, "3", True, posStart, totalCnt, dt2.Rows(i)("FILENAME").ToString)
-                                listParamNames.Clear() : listParamValues.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
+                                listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
                                 listParamNames.Add("FILEID") : listParamValues.Add(dtFileVersion.Rows(verNo)("FILEID").ToString)
-                                listSubset.Add(1)
+                                listDirections.Add(1)
                                 listParameters.Add(SqlDbType.Char)
                                 listsize.Add(15)
 
@@ -428,7 +428,7 @@ Public Class frmUpdateStatus
                                     byteArray = Nothing
                                     listParamValues.Add(DBNull.Value)
                                 End Try
-                                listSubset.Add(1)
+                                listDirections.Add(1)
                                 listParameters.Add(SqlDbType.VarBinary)
                                 If byteArray IsNot Nothing Then
                                     bytesize = byteArray.Length
@@ -436,7 +436,7 @@ Public Class frmUpdateStatus
                                     bytesize = 0
                                 End If
                                 listsize.Add(bytesize)
-                                storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listSubset, listBytes, listParameters, listsize)
+                                storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listDirections, listBytes, listParameters, listsize)
                             Next
                             dtFileVersion.Dispose()
                         End If
@@ -471,7 +471,7 @@ Public Class frmUpdateStatus
                 If ToNO > wfcnt Then
                     ToNO = wfcnt
                 End If
-                listParamNames.Clear() : listParamValues.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
+                listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
                 listParamNames.Add("MODE") : listParamValues.Add(2)
                 listParamNames.Add("FROMNO") : listParamValues.Add(FromNO)
                 listParamNames.Add("TONO") : listParamValues.Add(ToNO)
@@ -480,9 +480,9 @@ Public Class frmUpdateStatus
                 For i As Integer = 0 To dt2.Rows.Count - 1
                     Invoke(showDispaly, "3", True, posStart, totalCnt, IO.Path.GetFileName(dt2.Rows(i)("PHYSICALPATH").ToString))
 
-                    listParamNames.Clear() : listParamValues.Clear() : listSubset.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
+                    listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
                     listParamNames.Add("FILEID") : listParamValues.Add(dt2.Rows(i)("FFID").ToString)
-                    listSubset.Add(1)
+                    listDirections.Add(1)
                     listParameters.Add(SqlDbType.Char)
                     listsize.Add(15)
                     listParamNames.Add("DOCUMENT")
@@ -520,7 +520,7 @@ Public Class frmUpdateStatus
                         listParamValues.Add(DBNull.Value)
                     End Try
 
-                    listSubset.Add(1)
+                    listDirections.Add(1)
                     listParameters.Add(SqlDbType.VarBinary)
                     Dim bytesize As Long
                     If byteArray IsNot Nothing Then
@@ -529,7 +529,7 @@ Public Class frmUpdateStatus
                         bytesize = 0
                     End If
                     listsize.Add(bytesize)
-                    storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listSubset, listBytes, listParameters, listsize)
+                    storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listDirections, listBytes, listParameters, listsize)
                     Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("LastProcessedID", dt2.Rows(i)("FFID").ToString)
                     posStart = posStart + 1
                     Invoke(showDispaly, "2", True, fcnt + posStart + 1, totalCnt, IO.Path.GetFileName(dt2.Rows(i)("PHYSICALPATH").ToString))
