@@ -207,7 +207,7 @@ Public Class frmUpdateStatus
         Dim listParamValues As ArrayList
         Dim listDirections As ArrayList
         Dim listParameters As ArrayList
-        Dim listBytes As ArrayList
+        Dim listOutputValues As ArrayList
         Dim listsize As ArrayList
 
         Dim PhysicalDir As String
@@ -240,7 +240,7 @@ Public Class frmUpdateStatus
             listParamNames = New ArrayList()
             listParamValues = New ArrayList()
             listDirections = New ArrayList()
-            listBytes = New ArrayList()
+            listOutputValues = New ArrayList()
             listParameters = New ArrayList()
             listsize = New ArrayList()
 
@@ -300,7 +300,7 @@ Public Class frmUpdateStatus
                         ToNO = fcnt
                     End If
 
-                    listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
+                    listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParameters.Clear() : listsize.Clear()
                     listParamNames.Add("MODE") : listParamValues.Add(1)
                     listParamNames.Add("FROMNO") : listParamValues.Add(FromNO)
                     listParamNames.Add("TONO") : listParamValues.Add(ToNO)
@@ -308,7 +308,7 @@ Public Class frmUpdateStatus
                     Dim dt2 As DataTable = storeProcedureDataTable("GET_CONTAINERDATA", listParamNames, listParamValues, Nothing)
                     For i As Integer = 0 To dt2.Rows.Count - 1
                         Invoke(showDispaly, "3", True, posStart, totalCnt, dt2.Rows(i)("FILENAME").ToString)
-                        listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
+                        listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParameters.Clear() : listsize.Clear()
                         listParamNames.Add("FILEID") : listParamValues.Add(dt2.Rows(i)("FILEID").ToString)
                         listDirections.Add(1)
                         listParameters.Add(SqlDbType.Char)
@@ -370,12 +370,12 @@ Public Class frmUpdateStatus
                             bytesize = 0
                         End If
                         listsize.Add(bytesize)
-                        storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listDirections, listBytes, listParameters, listsize)
+                        storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listDirections, listOutputValues, listParameters, listsize)
                         If dt2.Rows(i)("VERSIONS") > 1 Then
                             Dim dtFileVersion As DataTable = cmdDataTable("SELECT FILEID FROM FILEVERSION WHERE SUBSTRING(FILEID,1,10)='" & dt2.Rows(i)("FILEID").ToString & "'")
                             For verNo As Int16 = 0 To dtFileVersion.Rows.Count - 1
                                 Invoke(showDispaly, "3", True, posStart, totalCnt, dt2.Rows(i)("FILENAME").ToString)
-                                listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
+                                listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParameters.Clear() : listsize.Clear()
                                 listParamNames.Add("FILEID") : listParamValues.Add(dtFileVersion.Rows(verNo)("FILEID").ToString)
                                 listDirections.Add(1)
                                 listParameters.Add(SqlDbType.Char)
@@ -436,7 +436,7 @@ Public Class frmUpdateStatus
                                     bytesize = 0
                                 End If
                                 listsize.Add(bytesize)
-                                storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listDirections, listBytes, listParameters, listsize)
+                                storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listDirections, listOutputValues, listParameters, listsize)
                             Next
                             dtFileVersion.Dispose()
                         End If
@@ -471,7 +471,7 @@ Public Class frmUpdateStatus
                 If ToNO > wfcnt Then
                     ToNO = wfcnt
                 End If
-                listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
+                listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParameters.Clear() : listsize.Clear()
                 listParamNames.Add("MODE") : listParamValues.Add(2)
                 listParamNames.Add("FROMNO") : listParamValues.Add(FromNO)
                 listParamNames.Add("TONO") : listParamValues.Add(ToNO)
@@ -480,7 +480,7 @@ Public Class frmUpdateStatus
                 For i As Integer = 0 To dt2.Rows.Count - 1
                     Invoke(showDispaly, "3", True, posStart, totalCnt, IO.Path.GetFileName(dt2.Rows(i)("PHYSICALPATH").ToString))
 
-                    listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listBytes.Clear() : listParameters.Clear() : listsize.Clear()
+                    listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParameters.Clear() : listsize.Clear()
                     listParamNames.Add("FILEID") : listParamValues.Add(dt2.Rows(i)("FFID").ToString)
                     listDirections.Add(1)
                     listParameters.Add(SqlDbType.Char)
@@ -529,7 +529,7 @@ Public Class frmUpdateStatus
                         bytesize = 0
                     End If
                     listsize.Add(bytesize)
-                    storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listDirections, listBytes, listParameters, listsize)
+                    storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listDirections, listOutputValues, listParameters, listsize)
                     Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("LastProcessedID", dt2.Rows(i)("FFID").ToString)
                     posStart = posStart + 1
                     Invoke(showDispaly, "2", True, fcnt + posStart + 1, totalCnt, IO.Path.GetFileName(dt2.Rows(i)("PHYSICALPATH").ToString))
