@@ -206,7 +206,7 @@ Public Class frmUpdateStatus
         Dim listParamNames As ArrayList
         Dim listParamValues As ArrayList
         Dim listDirections As ArrayList
-        Dim listParameters As ArrayList
+        Dim listParamTypes As ArrayList
         Dim listOutputValues As ArrayList
         Dim listsize As ArrayList
 
@@ -241,7 +241,7 @@ Public Class frmUpdateStatus
             listParamValues = New ArrayList()
             listDirections = New ArrayList()
             listOutputValues = New ArrayList()
-            listParameters = New ArrayList()
+            listParamTypes = New ArrayList()
             listsize = New ArrayList()
 
             If Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("LastProcessedID") Is Nothing Then
@@ -300,7 +300,7 @@ Public Class frmUpdateStatus
                         ToNO = fcnt
                     End If
 
-                    listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParameters.Clear() : listsize.Clear()
+                    listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParamTypes.Clear() : listsize.Clear()
                     listParamNames.Add("MODE") : listParamValues.Add(1)
                     listParamNames.Add("FROMNO") : listParamValues.Add(FromNO)
                     listParamNames.Add("TONO") : listParamValues.Add(ToNO)
@@ -308,10 +308,10 @@ Public Class frmUpdateStatus
                     Dim dt2 As DataTable = storeProcedureDataTable("GET_CONTAINERDATA", listParamNames, listParamValues, Nothing)
                     For i As Integer = 0 To dt2.Rows.Count - 1
                         Invoke(showDispaly, "3", True, posStart, totalCnt, dt2.Rows(i)("FILENAME").ToString)
-                        listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParameters.Clear() : listsize.Clear()
+                        listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParamTypes.Clear() : listsize.Clear()
                         listParamNames.Add("FILEID") : listParamValues.Add(dt2.Rows(i)("FILEID").ToString)
                         listDirections.Add(1)
-                        listParameters.Add(SqlDbType.Char)
+                        listParamTypes.Add(SqlDbType.Char)
                         listsize.Add(15)
 
                         listParamNames.Add("DOCUMENT")
@@ -362,7 +362,7 @@ Public Class frmUpdateStatus
                         End Try
 
                         listDirections.Add(1)
-                        listParameters.Add(SqlDbType.VarBinary)
+                        listParamTypes.Add(SqlDbType.VarBinary)
                         Dim bytesize As Long
                         If byteArray IsNot Nothing Then
                             bytesize = byteArray.Length
@@ -370,15 +370,15 @@ Public Class frmUpdateStatus
                             bytesize = 0
                         End If
                         listsize.Add(bytesize)
-                        storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listDirections, listOutputValues, listParameters, listsize)
+                        storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listDirections, listOutputValues, listParamTypes, listsize)
                         If dt2.Rows(i)("VERSIONS") > 1 Then
                             Dim dtFileVersion As DataTable = cmdDataTable("SELECT FILEID FROM FILEVERSION WHERE SUBSTRING(FILEID,1,10)='" & dt2.Rows(i)("FILEID").ToString & "'")
                             For verNo As Int16 = 0 To dtFileVersion.Rows.Count - 1
                                 Invoke(showDispaly, "3", True, posStart, totalCnt, dt2.Rows(i)("FILENAME").ToString)
-                                listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParameters.Clear() : listsize.Clear()
+                                listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParamTypes.Clear() : listsize.Clear()
                                 listParamNames.Add("FILEID") : listParamValues.Add(dtFileVersion.Rows(verNo)("FILEID").ToString)
                                 listDirections.Add(1)
-                                listParameters.Add(SqlDbType.Char)
+                                listParamTypes.Add(SqlDbType.Char)
                                 listsize.Add(15)
 
                                 listParamNames.Add("DOCUMENT")
@@ -429,14 +429,14 @@ Public Class frmUpdateStatus
                                     listParamValues.Add(DBNull.Value)
                                 End Try
                                 listDirections.Add(1)
-                                listParameters.Add(SqlDbType.VarBinary)
+                                listParamTypes.Add(SqlDbType.VarBinary)
                                 If byteArray IsNot Nothing Then
                                     bytesize = byteArray.Length
                                 Else
                                     bytesize = 0
                                 End If
                                 listsize.Add(bytesize)
-                                storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listDirections, listOutputValues, listParameters, listsize)
+                                storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listDirections, listOutputValues, listParamTypes, listsize)
                             Next
                             dtFileVersion.Dispose()
                         End If
@@ -471,7 +471,7 @@ Public Class frmUpdateStatus
                 If ToNO > wfcnt Then
                     ToNO = wfcnt
                 End If
-                listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParameters.Clear() : listsize.Clear()
+                listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParamTypes.Clear() : listsize.Clear()
                 listParamNames.Add("MODE") : listParamValues.Add(2)
                 listParamNames.Add("FROMNO") : listParamValues.Add(FromNO)
                 listParamNames.Add("TONO") : listParamValues.Add(ToNO)
@@ -480,10 +480,10 @@ Public Class frmUpdateStatus
                 For i As Integer = 0 To dt2.Rows.Count - 1
                     Invoke(showDispaly, "3", True, posStart, totalCnt, IO.Path.GetFileName(dt2.Rows(i)("PHYSICALPATH").ToString))
 
-                    listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParameters.Clear() : listsize.Clear()
+                    listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParamTypes.Clear() : listsize.Clear()
                     listParamNames.Add("FILEID") : listParamValues.Add(dt2.Rows(i)("FFID").ToString)
                     listDirections.Add(1)
-                    listParameters.Add(SqlDbType.Char)
+                    listParamTypes.Add(SqlDbType.Char)
                     listsize.Add(15)
                     listParamNames.Add("DOCUMENT")
                     Dim byteArray() As Byte
@@ -521,7 +521,7 @@ Public Class frmUpdateStatus
                     End Try
 
                     listDirections.Add(1)
-                    listParameters.Add(SqlDbType.VarBinary)
+                    listParamTypes.Add(SqlDbType.VarBinary)
                     Dim bytesize As Long
                     If byteArray IsNot Nothing Then
                         bytesize = byteArray.Length
@@ -529,7 +529,7 @@ Public Class frmUpdateStatus
                         bytesize = 0
                     End If
                     listsize.Add(bytesize)
-                    storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listDirections, listOutputValues, listParameters, listsize)
+                    storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listDirections, listOutputValues, listParamTypes, listsize)
                     Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("LastProcessedID", dt2.Rows(i)("FFID").ToString)
                     posStart = posStart + 1
                     Invoke(showDispaly, "2", True, fcnt + posStart + 1, totalCnt, IO.Path.GetFileName(dt2.Rows(i)("PHYSICALPATH").ToString))
