@@ -208,7 +208,7 @@ Public Class frmUpdateStatus
         Dim listDirections As ArrayList
         Dim listParamTypes As ArrayList
         Dim listOutputValues As ArrayList
-        Dim listsize As ArrayList
+        Dim listParamSizes As ArrayList
 
         Dim PhysicalDir As String
         Dim dt As DataTable = New DataTable
@@ -242,7 +242,7 @@ Public Class frmUpdateStatus
             listDirections = New ArrayList()
             listOutputValues = New ArrayList()
             listParamTypes = New ArrayList()
-            listsize = New ArrayList()
+            listParamSizes = New ArrayList()
 
             If Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("LastProcessedID") Is Nothing Then
                 Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("LastProcessedID", "")
@@ -300,7 +300,7 @@ Public Class frmUpdateStatus
                         ToNO = fcnt
                     End If
 
-                    listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParamTypes.Clear() : listsize.Clear()
+                    listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParamTypes.Clear() : listParamSizes.Clear()
                     listParamNames.Add("MODE") : listParamValues.Add(1)
                     listParamNames.Add("FROMNO") : listParamValues.Add(FromNO)
                     listParamNames.Add("TONO") : listParamValues.Add(ToNO)
@@ -308,11 +308,11 @@ Public Class frmUpdateStatus
                     Dim dt2 As DataTable = storeProcedureDataTable("GET_CONTAINERDATA", listParamNames, listParamValues, Nothing)
                     For i As Integer = 0 To dt2.Rows.Count - 1
                         Invoke(showDispaly, "3", True, posStart, totalCnt, dt2.Rows(i)("FILENAME").ToString)
-                        listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParamTypes.Clear() : listsize.Clear()
+                        listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParamTypes.Clear() : listParamSizes.Clear()
                         listParamNames.Add("FILEID") : listParamValues.Add(dt2.Rows(i)("FILEID").ToString)
                         listDirections.Add(1)
                         listParamTypes.Add(SqlDbType.Char)
-                        listsize.Add(15)
+                        listParamSizes.Add(15)
 
                         listParamNames.Add("DOCUMENT")
                         Dim byteArray() As Byte
@@ -369,17 +369,17 @@ Public Class frmUpdateStatus
                         Else
                             bytesize = 0
                         End If
-                        listsize.Add(bytesize)
-                        storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listDirections, listOutputValues, listParamTypes, listsize)
+                        listParamSizes.Add(bytesize)
+                        storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listDirections, listOutputValues, listParamTypes, listParamSizes)
                         If dt2.Rows(i)("VERSIONS") > 1 Then
                             Dim dtFileVersion As DataTable = cmdDataTable("SELECT FILEID FROM FILEVERSION WHERE SUBSTRING(FILEID,1,10)='" & dt2.Rows(i)("FILEID").ToString & "'")
                             For verNo As Int16 = 0 To dtFileVersion.Rows.Count - 1
                                 Invoke(showDispaly, "3", True, posStart, totalCnt, dt2.Rows(i)("FILENAME").ToString)
-                                listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParamTypes.Clear() : listsize.Clear()
+                                listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParamTypes.Clear() : listParamSizes.Clear()
                                 listParamNames.Add("FILEID") : listParamValues.Add(dtFileVersion.Rows(verNo)("FILEID").ToString)
                                 listDirections.Add(1)
                                 listParamTypes.Add(SqlDbType.Char)
-                                listsize.Add(15)
+                                listParamSizes.Add(15)
 
                                 listParamNames.Add("DOCUMENT")
 
@@ -435,8 +435,8 @@ Public Class frmUpdateStatus
                                 Else
                                     bytesize = 0
                                 End If
-                                listsize.Add(bytesize)
-                                storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listDirections, listOutputValues, listParamTypes, listsize)
+                                listParamSizes.Add(bytesize)
+                                storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listDirections, listOutputValues, listParamTypes, listParamSizes)
                             Next
                             dtFileVersion.Dispose()
                         End If
@@ -471,7 +471,7 @@ Public Class frmUpdateStatus
                 If ToNO > wfcnt Then
                     ToNO = wfcnt
                 End If
-                listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParamTypes.Clear() : listsize.Clear()
+                listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParamTypes.Clear() : listParamSizes.Clear()
                 listParamNames.Add("MODE") : listParamValues.Add(2)
                 listParamNames.Add("FROMNO") : listParamValues.Add(FromNO)
                 listParamNames.Add("TONO") : listParamValues.Add(ToNO)
@@ -480,11 +480,11 @@ Public Class frmUpdateStatus
                 For i As Integer = 0 To dt2.Rows.Count - 1
                     Invoke(showDispaly, "3", True, posStart, totalCnt, IO.Path.GetFileName(dt2.Rows(i)("PHYSICALPATH").ToString))
 
-                    listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParamTypes.Clear() : listsize.Clear()
+                    listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParamTypes.Clear() : listParamSizes.Clear()
                     listParamNames.Add("FILEID") : listParamValues.Add(dt2.Rows(i)("FFID").ToString)
                     listDirections.Add(1)
                     listParamTypes.Add(SqlDbType.Char)
-                    listsize.Add(15)
+                    listParamSizes.Add(15)
                     listParamNames.Add("DOCUMENT")
                     Dim byteArray() As Byte
 
@@ -528,8 +528,8 @@ Public Class frmUpdateStatus
                     Else
                         bytesize = 0
                     End If
-                    listsize.Add(bytesize)
-                    storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listDirections, listOutputValues, listParamTypes, listsize)
+                    listParamSizes.Add(bytesize)
+                    storeProcedureNonQuery("UPDATEFILESTREAM", listParamNames, listParamValues, listDirections, listOutputValues, listParamTypes, listParamSizes)
                     Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server", True).SetValue("LastProcessedID", dt2.Rows(i)("FFID").ToString)
                     posStart = posStart + 1
                     Invoke(showDispaly, "2", True, fcnt + posStart + 1, totalCnt, IO.Path.GetFileName(dt2.Rows(i)("PHYSICALPATH").ToString))
