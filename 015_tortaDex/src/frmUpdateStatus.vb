@@ -310,7 +310,7 @@ Public Class frmUpdateStatus
                         Invoke(showDispaly, "3", True, posStart, totalCnt, dt2.Rows(i)("FILENAME").ToString)
                         listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParamTypes.Clear() : listParamSizes.Clear()
                         listParamNames.Add("FILEID") : listParamValues.Add(dt2.Rows(i)("FILEID").ToString)
-                        listDirections.Add(1)
+                        listDirections.Add(ParameterDirection.Input)
                         listParamTypes.Add(SqlDbType.Char)
                         listParamSizes.Add(15)
 
@@ -361,7 +361,7 @@ Public Class frmUpdateStatus
                             listParamValues.Add(DBNull.Value)
                         End Try
 
-                        listDirections.Add(1)
+                        listDirections.Add(ParameterDirection.Input)
                         listParamTypes.Add(SqlDbType.VarBinary)
                         Dim bytesize As Long
                         If byteArray IsNot Nothing Then
@@ -377,7 +377,7 @@ Public Class frmUpdateStatus
                                 Invoke(showDispaly, "3", True, posStart, totalCnt, dt2.Rows(i)("FILENAME").ToString)
                                 listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParamTypes.Clear() : listParamSizes.Clear()
                                 listParamNames.Add("FILEID") : listParamValues.Add(dtFileVersion.Rows(verNo)("FILEID").ToString)
-                                listDirections.Add(1)
+                                listDirections.Add(ParameterDirection.Input)
                                 listParamTypes.Add(SqlDbType.Char)
                                 listParamSizes.Add(15)
 
@@ -428,7 +428,7 @@ Public Class frmUpdateStatus
                                     byteArray = Nothing
                                     listParamValues.Add(DBNull.Value)
                                 End Try
-                                listDirections.Add(1)
+                                listDirections.Add(ParameterDirection.Input)
                                 listParamTypes.Add(SqlDbType.VarBinary)
                                 If byteArray IsNot Nothing Then
                                     bytesize = byteArray.Length
@@ -482,7 +482,7 @@ Public Class frmUpdateStatus
 
                     listParamNames.Clear() : listParamValues.Clear() : listDirections.Clear() : listOutputValues.Clear() : listParamTypes.Clear() : listParamSizes.Clear()
                     listParamNames.Add("FILEID") : listParamValues.Add(dt2.Rows(i)("FFID").ToString)
-                    listDirections.Add(1)
+                    listDirections.Add(ParameterDirection.Input)
                     listParamTypes.Add(SqlDbType.Char)
                     listParamSizes.Add(15)
                     listParamNames.Add("DOCUMENT")
@@ -520,7 +520,7 @@ Public Class frmUpdateStatus
                         listParamValues.Add(DBNull.Value)
                     End Try
 
-                    listDirections.Add(1)
+                    listDirections.Add(ParameterDirection.Input)
                     listParamTypes.Add(SqlDbType.VarBinary)
                     Dim bytesize As Long
                     If byteArray IsNot Nothing Then
