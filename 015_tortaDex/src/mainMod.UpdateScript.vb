@@ -1198,7 +1198,7 @@ Partial Module mainMod
                     Dim colvalue As New ArrayList
                     Dim colDirection As New ArrayList
                     Dim coldatatype As New ArrayList
-                    Dim oldLengtht As New ArrayList
+                    Dim colSize As New ArrayList
                     Dim outValue As New ArrayList
                     Dim outputID As String
 
@@ -1206,58 +1206,58 @@ Partial Module mainMod
                     If cmdExecuteScalar("SELECT COUNT(*) FROM FOLDERSTRUCTURE WHERE FOLDERID='FD99999998'", False) = 0 Then
                         WriteLogServer("Start creating Archive Cabinet")
                         'Creating System Folder
-                        colname.Add("OPERATION") : colvalue.Add("IMPORT") : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(10)
-                        colname.Add("FOLDER_STATUS") : colvalue.Add("NEWFOLDER") : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(10)
-                        colname.Add("SRCFID") : colvalue.Add("") : colDirection.Add(1) : coldatatype.Add(SqlDbType.Char) : oldLengtht.Add(10)
-                        colname.Add("UID") : colvalue.Add("UR0000") : colDirection.Add(1) : coldatatype.Add(SqlDbType.Char) : oldLengtht.Add(6)
-                        colname.Add("FHEAD") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Char) : oldLengtht.Add(10)
-                        colname.Add("FNAME") : colvalue.Add("Archive") : colDirection.Add(1) : coldatatype.Add(SqlDbType.NVarChar) : oldLengtht.Add(250)
-                        colname.Add("FDESC") : colvalue.Add("Special system cabinet that stores archived documents processed by the Archive Policies.") : colDirection.Add(1) : coldatatype.Add(SqlDbType.NVarChar) : oldLengtht.Add(500)
-                        colname.Add("SECTIONID") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Char) : oldLengtht.Add(10)
+                        colname.Add("OPERATION") : colvalue.Add("IMPORT") : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(10)
+                        colname.Add("FOLDER_STATUS") : colvalue.Add("NEWFOLDER") : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(10)
+                        colname.Add("SRCFID") : colvalue.Add("") : colDirection.Add(1) : coldatatype.Add(SqlDbType.Char) : colSize.Add(10)
+                        colname.Add("UID") : colvalue.Add("UR0000") : colDirection.Add(1) : coldatatype.Add(SqlDbType.Char) : colSize.Add(6)
+                        colname.Add("FHEAD") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Char) : colSize.Add(10)
+                        colname.Add("FNAME") : colvalue.Add("Archive") : colDirection.Add(1) : coldatatype.Add(SqlDbType.NVarChar) : colSize.Add(250)
+                        colname.Add("FDESC") : colvalue.Add("Special system cabinet that stores archived documents processed by the Archive Policies.") : colDirection.Add(1) : coldatatype.Add(SqlDbType.NVarChar) : colSize.Add(500)
+                        colname.Add("SECTIONID") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Char) : colSize.Add(10)
                         ' The cabinet's SEID points at SE00000000, which the security step below
                         ' creates when absent. Its ATID is AT00000001, which the Track Movement
                         ' step moves to AT00000000.
-                        colname.Add("SEID") : colvalue.Add("SE00000000") : colDirection.Add(1) : coldatatype.Add(SqlDbType.Char) : oldLengtht.Add(10)
-                        colname.Add("SEFLAG") : colvalue.Add(False) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Bit) : oldLengtht.Add(1)
-                        colname.Add("RIGHTVALUE") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(1000)
-                        colname.Add("USERVALUE") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(1000)
-                        colname.Add("PFID") : colvalue.Add("PF00000002") : colDirection.Add(1) : coldatatype.Add(SqlDbType.Char) : oldLengtht.Add(10)
-                        colname.Add("PROFILEVALUE") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(1000)
-                        colname.Add("DEFAULTVALUE") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(1000)
-                        colname.Add("PFFLAG") : colvalue.Add(False) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Bit) : oldLengtht.Add(1)
-                        colname.Add("ATID") : colvalue.Add("AT00000001") : colDirection.Add(1) : coldatatype.Add(SqlDbType.Char) : oldLengtht.Add(10)
-                        colname.Add("ATFLAG") : colvalue.Add(False) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Bit) : oldLengtht.Add(1)
-                        colname.Add("AUDITVALUE") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(1000)
-                        colname.Add("PROPERTYVALUES") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(1000)
-                        colname.Add("ORDERINDEX") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(1000)
-                        colname.Add("PROFILEID") : colvalue.Add("PF0001") : colDirection.Add(1) : coldatatype.Add(SqlDbType.Char) : oldLengtht.Add(6)
-                        colname.Add("PROPERTYIDS") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(1000)
-                        colname.Add("PROPERTYVALS") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.NVarChar) : oldLengtht.Add(1000)
-                        colname.Add("CREATEDDATE") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.DateTime) : oldLengtht.Add(8)
-                        colname.Add("MODIFIEDDATE") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.DateTime) : oldLengtht.Add(8)
-                        colname.Add("ACCESSEDDATE") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.DateTime) : oldLengtht.Add(8)
+                        colname.Add("SEID") : colvalue.Add("SE00000000") : colDirection.Add(1) : coldatatype.Add(SqlDbType.Char) : colSize.Add(10)
+                        colname.Add("SEFLAG") : colvalue.Add(False) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Bit) : colSize.Add(1)
+                        colname.Add("RIGHTVALUE") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(1000)
+                        colname.Add("USERVALUE") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(1000)
+                        colname.Add("PFID") : colvalue.Add("PF00000002") : colDirection.Add(1) : coldatatype.Add(SqlDbType.Char) : colSize.Add(10)
+                        colname.Add("PROFILEVALUE") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(1000)
+                        colname.Add("DEFAULTVALUE") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(1000)
+                        colname.Add("PFFLAG") : colvalue.Add(False) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Bit) : colSize.Add(1)
+                        colname.Add("ATID") : colvalue.Add("AT00000001") : colDirection.Add(1) : coldatatype.Add(SqlDbType.Char) : colSize.Add(10)
+                        colname.Add("ATFLAG") : colvalue.Add(False) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Bit) : colSize.Add(1)
+                        colname.Add("AUDITVALUE") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(1000)
+                        colname.Add("PROPERTYVALUES") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(1000)
+                        colname.Add("ORDERINDEX") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(1000)
+                        colname.Add("PROFILEID") : colvalue.Add("PF0001") : colDirection.Add(1) : coldatatype.Add(SqlDbType.Char) : colSize.Add(6)
+                        colname.Add("PROPERTYIDS") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(1000)
+                        colname.Add("PROPERTYVALS") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.NVarChar) : colSize.Add(1000)
+                        colname.Add("CREATEDDATE") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.DateTime) : colSize.Add(8)
+                        colname.Add("MODIFIEDDATE") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.DateTime) : colSize.Add(8)
+                        colname.Add("ACCESSEDDATE") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.DateTime) : colSize.Add(8)
                         ' Flag 2 marks the ID that the procedure returns, and the code reads it
                         ' back as outValue(0).
-                        colname.Add("FOLDERID") : colvalue.Add(DBNull.Value) : colDirection.Add(2) : coldatatype.Add(SqlDbType.Char) : oldLengtht.Add(10)
-                        colname.Add("ICONID") : colvalue.Add(74) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Int) : oldLengtht.Add(2)
-                        colname.Add("ALERTFLAG") : colvalue.Add(False) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Bit) : oldLengtht.Add(1)
-                        colname.Add("ALERTNAME") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.NVarChar) : oldLengtht.Add(250)
-                        colname.Add("ALERTVALUE") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(1000)
-                        colname.Add("FREQTYPE") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(20)
-                        colname.Add("FREQDAY") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(10)
-                        colname.Add("FREQTIME") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(10)
-                        colname.Add("AUDITINHERIT") : colvalue.Add(0) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Bit) : oldLengtht.Add(1)
-                        colname.Add("NOTES") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.NVarChar) : oldLengtht.Add(1000)
-                        colname.Add("COLSHOWTOALL") : colvalue.Add(0) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Bit) : oldLengtht.Add(1)
-                        colname.Add("FLAGID") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Int) : oldLengtht.Add(4)
-                        colname.Add("WFID") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Char) : oldLengtht.Add(10)
-                        colname.Add("DISPLAYPROFILE") : colvalue.Add(0) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Bit) : oldLengtht.Add(1)
-                        colname.Add("STARTFROM") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(1)
-                        colname.Add("DOCID") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.NVarChar) : oldLengtht.Add(1)
-                        colname.Add("USEREMAIL") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.NVarChar) : oldLengtht.Add(1)
+                        colname.Add("FOLDERID") : colvalue.Add(DBNull.Value) : colDirection.Add(2) : coldatatype.Add(SqlDbType.Char) : colSize.Add(10)
+                        colname.Add("ICONID") : colvalue.Add(74) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Int) : colSize.Add(2)
+                        colname.Add("ALERTFLAG") : colvalue.Add(False) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Bit) : colSize.Add(1)
+                        colname.Add("ALERTNAME") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.NVarChar) : colSize.Add(250)
+                        colname.Add("ALERTVALUE") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(1000)
+                        colname.Add("FREQTYPE") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(20)
+                        colname.Add("FREQDAY") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(10)
+                        colname.Add("FREQTIME") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(10)
+                        colname.Add("AUDITINHERIT") : colvalue.Add(0) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Bit) : colSize.Add(1)
+                        colname.Add("NOTES") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.NVarChar) : colSize.Add(1000)
+                        colname.Add("COLSHOWTOALL") : colvalue.Add(0) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Bit) : colSize.Add(1)
+                        colname.Add("FLAGID") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Int) : colSize.Add(4)
+                        colname.Add("WFID") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Char) : colSize.Add(10)
+                        colname.Add("DISPLAYPROFILE") : colvalue.Add(0) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Bit) : colSize.Add(1)
+                        colname.Add("STARTFROM") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(1)
+                        colname.Add("DOCID") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.NVarChar) : colSize.Add(1)
+                        colname.Add("USEREMAIL") : colvalue.Add(DBNull.Value) : colDirection.Add(1) : coldatatype.Add(SqlDbType.NVarChar) : colSize.Add(1)
 
 
-                        storeProcedureNonQuery("NEWFOLDER", colname, colvalue, colDirection, outValue, coldatatype, oldLengtht)
+                        storeProcedureNonQuery("NEWFOLDER", colname, colvalue, colDirection, outValue, coldatatype, colSize)
                         outputID = outValue(0)
                         ' The generated ID is renamed to the fixed FD99999998 that the check above
                         ' looks for.
@@ -1276,16 +1276,16 @@ Partial Module mainMod
                         colvalue.Clear()
                         colDirection.Clear()
                         coldatatype.Clear()
-                        oldLengtht.Clear()
+                        colSize.Clear()
                         outValue.Clear()
-                        colname.Add("ANAME") : colvalue.Add("Track Movements") : colDirection.Add(1) : coldatatype.Add(SqlDbType.NVarChar) : oldLengtht.Add(250)
-                        colname.Add("ADESC") : colvalue.Add("Tracks documents movements and deletes") : colDirection.Add(1) : coldatatype.Add(SqlDbType.NVarChar) : oldLengtht.Add(250)
-                        colname.Add("USERTEMP") : colvalue.Add(1) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Bit) : oldLengtht.Add(1)
-                        colname.Add("TEMPLOCK") : colvalue.Add(0) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Bit) : oldLengtht.Add(1)
-                        colname.Add("AUDITFLAG") : colvalue.Add("00000010000110111101001000000") : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(1000)
-                        colname.Add("UID") : colvalue.Add("UR0000") : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(6)
-                        colname.Add("ATTEMPID") : colvalue.Add(DBNull.Value) : colDirection.Add(2) : coldatatype.Add(SqlDbType.Char) : oldLengtht.Add(10)
-                        storeProcedureNonQuery("NEWAUDITTEMPLATE", colname, colvalue, colDirection, outValue, coldatatype, oldLengtht)
+                        colname.Add("ANAME") : colvalue.Add("Track Movements") : colDirection.Add(1) : coldatatype.Add(SqlDbType.NVarChar) : colSize.Add(250)
+                        colname.Add("ADESC") : colvalue.Add("Tracks documents movements and deletes") : colDirection.Add(1) : coldatatype.Add(SqlDbType.NVarChar) : colSize.Add(250)
+                        colname.Add("USERTEMP") : colvalue.Add(1) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Bit) : colSize.Add(1)
+                        colname.Add("TEMPLOCK") : colvalue.Add(0) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Bit) : colSize.Add(1)
+                        colname.Add("AUDITFLAG") : colvalue.Add("00000010000110111101001000000") : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(1000)
+                        colname.Add("UID") : colvalue.Add("UR0000") : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(6)
+                        colname.Add("ATTEMPID") : colvalue.Add(DBNull.Value) : colDirection.Add(2) : coldatatype.Add(SqlDbType.Char) : colSize.Add(10)
+                        storeProcedureNonQuery("NEWAUDITTEMPLATE", colname, colvalue, colDirection, outValue, coldatatype, colSize)
                         outputID = outValue(0)
                         ' The new ID is changed in both TEMPLATEMASTER and AUDITTEMPLATE, so both
                         ' tables hold the same AT00000000 ID.
@@ -1311,17 +1311,17 @@ Partial Module mainMod
                         colvalue.Clear()
                         colDirection.Clear()
                         coldatatype.Clear()
-                        oldLengtht.Clear()
+                        colSize.Clear()
                         outValue.Clear()
-                        colname.Add("SNAME") : colvalue.Add("Archive Access") : colDirection.Add(1) : coldatatype.Add(SqlDbType.NVarChar) : oldLengtht.Add(250)
-                        colname.Add("SDESC") : colvalue.Add("System template to specify access to the Archive area") : colDirection.Add(1) : coldatatype.Add(SqlDbType.NVarChar) : oldLengtht.Add(250)
-                        colname.Add("USERTEMP") : colvalue.Add(1) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Bit) : oldLengtht.Add(1)
-                        colname.Add("TEMPLOCK") : colvalue.Add(0) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Bit) : oldLengtht.Add(1)
-                        colname.Add("USERFLAG") : colvalue.Add("GR0001") : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(15)
-                        colname.Add("RIGHTFLAG") : colvalue.Add("YYYYYYYYYYYY") : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(15)
-                        colname.Add("UID") : colvalue.Add("UR0000") : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(6)
-                        colname.Add("SETEMPID") : colvalue.Add(DBNull.Value) : colDirection.Add(2) : coldatatype.Add(SqlDbType.Char) : oldLengtht.Add(10)
-                        storeProcedureNonQuery("NEWSECURITYTEMPLATE", colname, colvalue, colDirection, outValue, coldatatype, oldLengtht)
+                        colname.Add("SNAME") : colvalue.Add("Archive Access") : colDirection.Add(1) : coldatatype.Add(SqlDbType.NVarChar) : colSize.Add(250)
+                        colname.Add("SDESC") : colvalue.Add("System template to specify access to the Archive area") : colDirection.Add(1) : coldatatype.Add(SqlDbType.NVarChar) : colSize.Add(250)
+                        colname.Add("USERTEMP") : colvalue.Add(1) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Bit) : colSize.Add(1)
+                        colname.Add("TEMPLOCK") : colvalue.Add(0) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Bit) : colSize.Add(1)
+                        colname.Add("USERFLAG") : colvalue.Add("GR0001") : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(15)
+                        colname.Add("RIGHTFLAG") : colvalue.Add("YYYYYYYYYYYY") : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(15)
+                        colname.Add("UID") : colvalue.Add("UR0000") : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(6)
+                        colname.Add("SETEMPID") : colvalue.Add(DBNull.Value) : colDirection.Add(2) : coldatatype.Add(SqlDbType.Char) : colSize.Add(10)
+                        storeProcedureNonQuery("NEWSECURITYTEMPLATE", colname, colvalue, colDirection, outValue, coldatatype, colSize)
                         outputID = outValue(0)
                         ' Applies the same two-table rename as the audit template, this time to
                         ' SE00000000.
@@ -1353,34 +1353,34 @@ Partial Module mainMod
                     Dim colvalue As New ArrayList
                     Dim colDirection As New ArrayList
                     Dim coldatatype As New ArrayList
-                    Dim oldLengtht As New ArrayList
+                    Dim colSize As New ArrayList
                     Dim outValue As New ArrayList
                     Dim objFav As New MelranexMisc.Favorites
                     For ix As Short = 0 To dtUserList.Rows.Count - 1
 
-                        colname.Add("INTID") : colvalue.Add(0) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Int) : oldLengtht.Add(4)
-                        colname.Add("FFID") : colvalue.Add("MWRAC") : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(10)
-                        colname.Add("UID") : colvalue.Add(dtUserList.Rows(ix)("USERID").ToString) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(6)
+                        colname.Add("INTID") : colvalue.Add(0) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Int) : colSize.Add(4)
+                        colname.Add("FFID") : colvalue.Add("MWRAC") : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(10)
+                        colname.Add("UID") : colvalue.Add(dtUserList.Rows(ix)("USERID").ToString) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(6)
                         ' The lists are cleared after each call because the next call reuses them.
-                        storeProcedureNonQuery("UPDATEFAVORITE", colname, colvalue, colDirection, outValue, coldatatype, oldLengtht)
+                        storeProcedureNonQuery("UPDATEFAVORITE", colname, colvalue, colDirection, outValue, coldatatype, colSize)
                         colname.Clear()
                         colvalue.Clear()
                         colDirection.Clear()
                         outValue.Clear()
                         coldatatype.Clear()
-                        oldLengtht.Clear()
+                        colSize.Clear()
 
 
-                        colname.Add("INTID") : colvalue.Add(0) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Int) : oldLengtht.Add(4)
-                        colname.Add("FFID") : colvalue.Add("MWRAN") : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(10)
-                        colname.Add("UID") : colvalue.Add(dtUserList.Rows(ix)("USERID").ToString) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : oldLengtht.Add(6)
-                        storeProcedureNonQuery("UPDATEFAVORITE", colname, colvalue, colDirection, outValue, coldatatype, oldLengtht)
+                        colname.Add("INTID") : colvalue.Add(0) : colDirection.Add(1) : coldatatype.Add(SqlDbType.Int) : colSize.Add(4)
+                        colname.Add("FFID") : colvalue.Add("MWRAN") : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(10)
+                        colname.Add("UID") : colvalue.Add(dtUserList.Rows(ix)("USERID").ToString) : colDirection.Add(1) : coldatatype.Add(SqlDbType.VarChar) : colSize.Add(6)
+                        storeProcedureNonQuery("UPDATEFAVORITE", colname, colvalue, colDirection, outValue, coldatatype, colSize)
                         colname.Clear()
                         colvalue.Clear()
                         colDirection.Clear()
                         outValue.Clear()
                         coldatatype.Clear()
-                        oldLengtht.Clear()
+                        colSize.Clear()
 
                     Next
                     objFav.Dispose()
