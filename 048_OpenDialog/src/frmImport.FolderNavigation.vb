@@ -370,9 +370,9 @@ exit1:      Try
     ''' </summary>
     Private Function CheckOpen(path As String) As Boolean
         Try
-            Dim file_path As Integer = FreeFile()
-            FileOpen(file_path, path, OpenMode.Random, OpenAccess.Read, OpenShare.LockRead)
-            FileClose(file_path)
+            Dim fileNumber As Integer = FreeFile()
+            FileOpen(fileNumber, path, OpenMode.Random, OpenAccess.Read, OpenShare.LockRead)
+            FileClose(fileNumber)
             Return True
         Catch ex As Exception
             If File.Exists(path) Then
