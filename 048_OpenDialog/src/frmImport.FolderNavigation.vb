@@ -38,7 +38,7 @@ Partial Public Class frmImport
                     strnamepath = FileListView.SelectedItems(0).Tag
                 End If
 
-                Dim strmyvar As String
+                Dim strTag As String
                 Dim a1 As Short
                 a1 = CShort(FileListView.SelectedItems(0).ImageIndex)
                 Dim j, i As Integer
@@ -48,10 +48,10 @@ Partial Public Class frmImport
                     blnfocus = False
                 End If
                 WaitCursor()
-                strmyvar = FileListView.SelectedItems(0).Tag.ToString
+                strTag = FileListView.SelectedItems(0).Tag.ToString
                 ' The tag holds a code for the special places (DT, MC, MN, MD, MWN) and otherwise
                 ' a path or "EN".
-                Select Case strmyvar
+                Select Case strTag
                     Case "DT"
                         Node1 = trvDir.FocusedNode
                         DesktopFolder()
