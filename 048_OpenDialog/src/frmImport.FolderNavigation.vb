@@ -39,8 +39,8 @@ Partial Public Class frmImport
                 End If
 
                 Dim strTag As String
-                Dim a1 As Short
-                a1 = CShort(FileListView.SelectedItems(0).ImageIndex)
+                Dim imgIndex As Short
+                imgIndex = CShort(FileListView.SelectedItems(0).ImageIndex)
                 Dim j, i As Integer
                 ' Refocuses the last tree node before the selection is acted on.
                 If blnfocus Then
@@ -261,9 +261,9 @@ Partial Public Class frmImport
                                                 If trvDir.FocusedNode.Nodes(j).Item(1).ToString = strnam Then
                                                     trvDir.SetFocusedNode(trvDir.FocusedNode.Nodes(j))
                                                     Node1 = trvDir.FocusedNode
-                                                    ' a1 is the list item's icon index, read before the
+                                                    ' imgIndex is the list item's icon index, read before the
                                                     ' list is refilled.
-                                                    setimage(strnam, a1)
+                                                    setimage(strnam, imgIndex)
                                                     Childfolder(strnamepath)
                                                     DefaultCursorSB()
                                                     Exit Sub
