@@ -403,9 +403,9 @@ Partial Public Class frmImport
 
                             Dim intcount As Long = 0
 
-                            Dim blncount As Long = 0
+                            Dim lngVisited As Long = 0
 
-                            ' Visits each remembered index once; blncount ends the loop after the
+                            ' Visits each remembered index once; lngVisited ends the loop after the
                             ' last one.
                             While arrSelectedItems.Count <> 0
 
@@ -415,9 +415,9 @@ Partial Public Class frmImport
 
                                 intcount = intcount + 1
 
-                                blncount = blncount + 1
+                                lngVisited = lngVisited + 1
 
-                                If blncount = arrSelectedItems.Count Then
+                                If lngVisited = arrSelectedItems.Count Then
 
                                     Exit While
 
