@@ -178,13 +178,13 @@ Partial Public Class frmImport
 
                 ' The first two characters of the drive text, such as "D:", form the WMI device
                 ' id.
-                Dim dt = New ManagementObject("win32_logicaldisk.deviceid='" & strDrive.Substring(0, 2) & "'")
+                Dim disk = New ManagementObject("win32_logicaldisk.deviceid='" & strDrive.Substring(0, 2) & "'")
 
-                dt.Get()
+                disk.Get()
 
                 ' A Win32_LogicalDisk DriveType of 5 is a compact disc drive, where the folder is
                 ' refused.
-                If dt("DriveType").ToString() = 5 Then
+                If disk("DriveType").ToString() = 5 Then
 
                     drive.Text = My.Resources.CreateFolder & vbCrLf & vbCrLf & My.Resources.Access_denied
                     XtraMessageBox.Show(Message("A8"), strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Warning)
