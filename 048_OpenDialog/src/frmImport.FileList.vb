@@ -339,7 +339,7 @@ Partial Public Class frmImport
                 str = trvDir.FocusedNode.GetDisplayText(0)
             End If
 
-            Dim nodInSubString As System.Windows.Forms.ListViewItem
+            Dim netItem As System.Windows.Forms.ListViewItem
             Dim j As Short
             ' Clear also removes the columns, so the headers are recreated before the items are
             ' added.
@@ -351,12 +351,12 @@ Partial Public Class frmImport
             For i As Short = 0 To (listarr.Count - 1)
                 If blnGroupsOnly = True Then
                     If Not listarr(i).ToString.StartsWith("\\") Then
-                        nodInSubString = New System.Windows.Forms.ListViewItem(listarr(i).ToString)
-                        nodInSubString.Tag = "MWN"
-                        nodInSubString.SubItems.Add("MWN1")
-                        nodInSubString.ImageIndex = 11
+                        netItem = New System.Windows.Forms.ListViewItem(listarr(i).ToString)
+                        netItem.Tag = "MWN"
+                        netItem.SubItems.Add("MWN1")
+                        netItem.ImageIndex = 11
 
-                        itemcol.Add(nodInSubString)
+                        itemcol.Add(netItem)
                     End If
                 Else
                     If listarr(i).ToString = str Then
@@ -369,15 +369,15 @@ Partial Public Class frmImport
                                 ' The display text drops the leading "\\" and the tag keeps the
                                 ' full name, e.g. "\\PC1" shows as "PC1".
                                 strn = listarr(j).ToString.Substring(2)
-                                nodInSubString = New System.Windows.Forms.ListViewItem(strn)
-                                nodInSubString.Tag = listarr(j).ToString
-                                nodInSubString.SubItems.Add("")
-                                nodInSubString.SubItems.Add("")
-                                nodInSubString.SubItems.Add("")
-                                nodInSubString.SubItems.Add("Shell")
-                                nodInSubString.ImageIndex = 5
+                                netItem = New System.Windows.Forms.ListViewItem(strn)
+                                netItem.Tag = listarr(j).ToString
+                                netItem.SubItems.Add("")
+                                netItem.SubItems.Add("")
+                                netItem.SubItems.Add("")
+                                netItem.SubItems.Add("Shell")
+                                netItem.ImageIndex = 5
 
-                                itemcol.Add(nodInSubString)
+                                itemcol.Add(netItem)
                             End If
                         Next
                     End If
