@@ -452,19 +452,19 @@ Partial Module mainMod
     Public Function cmdDataTable(ByVal cmdText As String) As DataTable
         Dim cmd As New SqlCommand
         Dim dt As New DataTable
-        Dim ds As New SqlDataAdapter
+        Dim da As New SqlDataAdapter
         Try
             cmd.CommandText = cmdText
             cmd.Connection = conn
             cmd.CommandTimeout = 0
-            ds.SelectCommand = cmd
-            ds.Fill(dt)
+            da.SelectCommand = cmd
+            da.Fill(dt)
             cmdDataTable = dt
         Catch ex As Exception
             WriteLogServer("Error in cmdDataTable" & vbCrLf & ex.ToString)
             Throw ex
         Finally
-            ds.Dispose()
+            da.Dispose()
             cmd.Dispose()
             dt.Dispose()
         End Try
