@@ -156,19 +156,19 @@ Partial Module mainMod
                         ' A row with no FILEID is a folder flag and goes to FOLDERSTRUCTURE; any
                         ' other row goes to CONTAINER. FLAGASSIGN is dropped afterwards, so
                         ' running this again makes the SELECT fail into the Catch below.
-                        Dim ditd As DataTable = cmdDataTable("SELECT * FROM FLAGASSIGN")
-                        For k As Integer = 0 To ditd.Rows.Count - 1
-                            If IsDBNull(ditd.Rows(k)("FILEID")) Then
-                                cmdExecuteNonQuery("UPDATE FOLDERSTRUCTURE SET FLAGID='" & Microsoft.VisualBasic.Strings.Replace(ditd.Rows(k)("FLAGID").ToString, "'", "''") & "' WHERE FOLDERID='" & Microsoft.VisualBasic.Strings.Replace(ditd.Rows(k)("FOLDERID").ToString, "'", "''") & "' ")
+                        Dim dtFlagAssign As DataTable = cmdDataTable("SELECT * FROM FLAGASSIGN")
+                        For k As Integer = 0 To dtFlagAssign.Rows.Count - 1
+                            If IsDBNull(dtFlagAssign.Rows(k)("FILEID")) Then
+                                cmdExecuteNonQuery("UPDATE FOLDERSTRUCTURE SET FLAGID='" & Microsoft.VisualBasic.Strings.Replace(dtFlagAssign.Rows(k)("FLAGID").ToString, "'", "''") & "' WHERE FOLDERID='" & Microsoft.VisualBasic.Strings.Replace(dtFlagAssign.Rows(k)("FOLDERID").ToString, "'", "''") & "' ")
                             Else
-                                cmdExecuteNonQuery("UPDATE CONTAINER SET FLAGID='" & Microsoft.VisualBasic.Strings.Replace(ditd.Rows(k)("FLAGID").ToString, "'", "''") & "' WHERE FILEID='" & Microsoft.VisualBasic.Strings.Replace(ditd.Rows(k)("FILEID").ToString, "'", "''") & "' ")
+                                cmdExecuteNonQuery("UPDATE CONTAINER SET FLAGID='" & Microsoft.VisualBasic.Strings.Replace(dtFlagAssign.Rows(k)("FLAGID").ToString, "'", "''") & "' WHERE FILEID='" & Microsoft.VisualBasic.Strings.Replace(dtFlagAssign.Rows(k)("FILEID").ToString, "'", "''") & "' ")
                             End If
 
                         Next
                         WriteLogServer("Transferred flag assign records to container and foderstructure")
 
                         cmdExecuteNonQuery("IF EXISTS (SELECT * FROM sys.tables WHERE Name = N'FLAGASSIGN') DROP TABLE FLAGASSIGN")
-                        ditd.Dispose()
+                        dtFlagAssign.Dispose()
                         dt.Dispose()
                         WriteLogServer("FlagAssign removed")
 
