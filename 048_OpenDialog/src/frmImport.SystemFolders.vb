@@ -530,17 +530,17 @@ Partial Public Class frmImport
         ' At level 1 the desktop is listed whatever the node's path. At any other level the folder
         ' in Item(1) is listed. Each child keeps its full path in both Tag and Item(1).
         Try
-            Dim X As String()
+            Dim subFolders As String()
             If dtfnode.Level = 1 Then
-                X = Directory.GetDirectories(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
+                subFolders = Directory.GetDirectories(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
             Else
-                X = Directory.GetDirectories(dtfnode.Item(1))
+                subFolders = Directory.GetDirectories(dtfnode.Item(1))
             End If
 
             trvDir.BeginUnboundLoad()
             WaitCursor()
             _iconIndex = GetIconIDX("FD", "")
-            For Each strname As String In X
+            For Each strname As String In subFolders
                 Dim nd As TreeListNode
                 nd = trvDir.AppendNode(New Object() {strname.Substring(strname.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)}, dtfnode.Id, -1, -1, _iconIndex)
                 nd.Tag = strname
