@@ -560,13 +560,13 @@ Partial Public Class frmImport
     Public Sub InitMycomputer(ByVal mcnode As TreeListNode)
         ' Adds one expandable node per logical drive under mcnode, each tagged "MC" with its root
         ' path in Item(1).
-        Dim X As String()
+        Dim drives As String()
         Dim index As Integer
         Try
             trvDir.BeginUnboundLoad()
             WaitCursor()
-            X = Directory.GetLogicalDrives()
-            For Each drivename In X
+            drives = Directory.GetLogicalDrives()
+            For Each drivename In drives
                 _iconIndex = GetIconIDX("DRV", "")
                 Dim nd As TreeListNode
                 nd = trvDir.AppendNode(New Object() {drivename}, mcnode.Id, -1, -1, _iconIndex)
