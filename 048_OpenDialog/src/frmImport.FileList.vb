@@ -577,11 +577,11 @@ Partial Public Class frmImport
                     btnNew.Enabled = True
                     ' A tag equal to a logical drive string, such as "C:\", is shown as a drive.
                     ' Any other tag is taken as a folder path.
-                    Dim dir As String() = IO.Directory.GetLogicalDrives
+                    Dim drives As String() = IO.Directory.GetLogicalDrives
                     Dim Path As String
 
                     _iconIndex = GetIconIDX("DRV", "")
-                    For Each drv As String In dir
+                    For Each drv As String In drives
                         If drv = trvDir.FocusedNode.Tag.ToString Then
                             setimage(trvDir.FocusedNode.Tag.ToString, _iconIndex)
                             Childfolder(trvDir.FocusedNode.Tag.ToString)
