@@ -39,7 +39,7 @@ Partial Public Class frmServer
             btnLogout.Enabled = True
             ' In connect mode 3 the form runs from the tray only. Logout is disabled and Exit
             ' stays enabled.
-            If strConnectMode = 3 Then
+            If strConnectMode = ConnMode.Logoff Then
                 dvpNotifyIcon.Visible = True
                 dvpNotifyIcon.Text = My.Resources.DVSB_LogOff
                 NotifyIconMenu()
