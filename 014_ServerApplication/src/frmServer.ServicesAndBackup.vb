@@ -365,7 +365,7 @@ Partial Public Class frmServer
         Start_Service(Service.All)
         ServiceControll()
         RefreshIcon()
-        showtab_change(strConnectMode <> 3, "SERVER")
+        showtab_change(strConnectMode <> ConnMode.Logoff, "SERVER")
         DefaultCursorSB()
     End Sub
 
