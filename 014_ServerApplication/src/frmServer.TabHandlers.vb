@@ -446,7 +446,7 @@ Partial Public Class frmServer
                 ' The tempdb collation is read before the move, while objDB still points at the
                 ' current database, so it is available to changeColation afterwards. It is not
                 ' read when strConnectMode is 3.
-                If strConnectMode <> 3 Then preCollation = objDB.cmdExecuteScalar("SELECT DATABASEPROPERTYEX('tempdb', 'Collation') SQLCollation", False)
+                If strConnectMode <> ConnMode.Logoff Then preCollation = objDB.cmdExecuteScalar("SELECT DATABASEPROPERTYEX('tempdb', 'Collation') SQLCollation", False)
 
                 If txtDocsLocation1.Text.ToString.EndsWith("\") Then
                     If strdocs = txtDocsLocation1.Text.Trim & "DVSB Data" Then
