@@ -310,7 +310,7 @@ Partial Public Class frmServer
             RefreshIcon()
             ' Connect mode 3 always restricts the view to SERVER. Otherwise the checks run after
             ' the stop, so a stopped SQL service or file server also forces the SERVER view.
-            If strConnectMode = 3 Then
+            If strConnectMode = ConnMode.Logoff Then
                 showtab_change(False, "SERVER")
             Else
                 If (chkServices("sqlservices") = False Or chkServices("fileserver") = False) Then
