@@ -548,7 +548,7 @@ Partial Public Class frmServer
             ' the new state.
             RefreshIcon()
             ' Mode 3 always passes False with "SERVER", whichever service was started.
-            If strConnectMode = 3 Then
+            If strConnectMode = ConnMode.Logoff Then
                 showtab_change(False, "SERVER")
             Else
                 If gvServices.GetFocusedRowCellValue("Tag").ToString() = "SERVER" Then
