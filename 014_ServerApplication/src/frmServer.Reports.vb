@@ -302,7 +302,7 @@ Partial Public Class frmServer
                 ' The title goes in the middle of the three header areas. The empty strings keep
                 ' the left and right areas blank.
                 pageHF.Header.Content.AddRange(New String() {"", sHeader, ""})
-                CType(ps.PreviewFormEx, DevExpress.XtraEditors.XtraForm).Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
+                ps.PreviewFormEx.Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
                 ' The page counter placeholder is filled in on each page when the document is
                 ' built.
                 pageHF.Footer.Content.Add("[Page # of Pages #]")
@@ -311,15 +311,15 @@ Partial Public Class frmServer
                 pageHF.Footer.Content.Add(Date.Now)
 
                 pl.Component = gdPrint
-                CType(ps.PreviewFormEx, Form).WindowState = FormWindowState.Normal
-                CType(ps.PreviewFormEx, Form).StartPosition = FormStartPosition.CenterScreen
+                ps.PreviewFormEx.WindowState = FormWindowState.Normal
+                ps.PreviewFormEx.StartPosition = FormStartPosition.CenterScreen
                 ' Hides the Print Direct command, so printing from the preview always goes through
                 ' the print dialog.
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
-                CType(ps.PreviewFormEx, Form).AutoScroll = False
+                ps.PreviewFormEx.PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
+                ps.PreviewFormEx.AutoScroll = False
                 ps.ShowPrintStatusDialog = False
                 ps.ShowMarginsWarning = False
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintControl.ShowPageMargins = False
+                ps.PreviewFormEx.PrintControl.ShowPageMargins = False
                 ' After an export, the user is asked whether to open the exported file. Export
                 ' options are not shown beforehand.
                 ps.ExportOptions.PrintPreview.ActionAfterExport = DevExpress.XtraPrinting.ActionAfterExport.AskUser
@@ -351,18 +351,18 @@ Partial Public Class frmServer
                 Dim sHeader As String
                 sHeader = strHeaderCaption & vbCrLf & SubTitle
                 pageHF.Header.Content.AddRange(New String() {"", sHeader, ""})
-                CType(ps.PreviewFormEx, DevExpress.XtraEditors.XtraForm).Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
+                ps.PreviewFormEx.Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
                 pageHF.Footer.Content.Add("[Page # of Pages #]")
                 pageHF.Footer.Content.Add(Date.Now)
 
                 pl.Component = gdPrint
-                CType(ps.PreviewFormEx, Form).WindowState = FormWindowState.Normal
-                CType(ps.PreviewFormEx, Form).StartPosition = FormStartPosition.CenterScreen
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
-                CType(ps.PreviewFormEx, Form).AutoScroll = False
+                ps.PreviewFormEx.WindowState = FormWindowState.Normal
+                ps.PreviewFormEx.StartPosition = FormStartPosition.CenterScreen
+                ps.PreviewFormEx.PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
+                ps.PreviewFormEx.AutoScroll = False
                 ps.ShowPrintStatusDialog = False
                 ps.ShowMarginsWarning = False
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintControl.ShowPageMargins = False
+                ps.PreviewFormEx.PrintControl.ShowPageMargins = False
                 ps.ExportOptions.PrintPreview.ActionAfterExport = DevExpress.XtraPrinting.ActionAfterExport.AskUser
                 ps.ExportOptions.PrintPreview.ShowOptionsBeforeExport = False
                 compositeLink.PrintingSystem = ps
@@ -432,18 +432,18 @@ Partial Public Class frmServer
                 ' two-line height as the reports that print a subtitle.
                 sHeader = strHeaderCaption & vbCrLf & " "
                 pageHF.Header.Content.AddRange(New String() {"", sHeader, ""})
-                CType(ps.PreviewFormEx, DevExpress.XtraEditors.XtraForm).Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
+                ps.PreviewFormEx.Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
                 pageHF.Footer.Content.Add("[Page # of Pages #]")
                 pageHF.Footer.Content.Add(Date.Now)
 
                 pl.Component = gdPrint
-                CType(ps.PreviewFormEx, Form).WindowState = FormWindowState.Normal
-                CType(ps.PreviewFormEx, Form).StartPosition = FormStartPosition.CenterScreen
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
-                CType(ps.PreviewFormEx, Form).AutoScroll = False
+                ps.PreviewFormEx.WindowState = FormWindowState.Normal
+                ps.PreviewFormEx.StartPosition = FormStartPosition.CenterScreen
+                ps.PreviewFormEx.PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
+                ps.PreviewFormEx.AutoScroll = False
                 ps.ShowPrintStatusDialog = False
                 ps.ShowMarginsWarning = False
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintControl.ShowPageMargins = False
+                ps.PreviewFormEx.PrintControl.ShowPageMargins = False
                 ps.ExportOptions.PrintPreview.ActionAfterExport = DevExpress.XtraPrinting.ActionAfterExport.AskUser
                 ps.ExportOptions.PrintPreview.ShowOptionsBeforeExport = False
                 compositeLink.PrintingSystem = ps
@@ -515,18 +515,18 @@ Partial Public Class frmServer
                 Dim sHeader As String
                 sHeader = strHeaderCaption & vbCrLf & " "
                 pageHF.Header.Content.AddRange(New String() {"", sHeader, ""})
-                CType(ps.PreviewFormEx, DevExpress.XtraEditors.XtraForm).Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
+                ps.PreviewFormEx.Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
                 pageHF.Footer.Content.Add("[Page # of Pages #]")
                 pageHF.Footer.Content.Add(Date.Now)
 
                 pl.Component = gdPrint
-                CType(ps.PreviewFormEx, Form).WindowState = FormWindowState.Normal
-                CType(ps.PreviewFormEx, Form).StartPosition = FormStartPosition.CenterScreen
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
-                CType(ps.PreviewFormEx, Form).AutoScroll = False
+                ps.PreviewFormEx.WindowState = FormWindowState.Normal
+                ps.PreviewFormEx.StartPosition = FormStartPosition.CenterScreen
+                ps.PreviewFormEx.PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
+                ps.PreviewFormEx.AutoScroll = False
                 ps.ShowPrintStatusDialog = False
                 ps.ShowMarginsWarning = False
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintControl.ShowPageMargins = False
+                ps.PreviewFormEx.PrintControl.ShowPageMargins = False
                 ps.ExportOptions.PrintPreview.ActionAfterExport = DevExpress.XtraPrinting.ActionAfterExport.AskUser
                 ps.ExportOptions.PrintPreview.ShowOptionsBeforeExport = False
                 compositeLink.PrintingSystem = ps
@@ -594,18 +594,18 @@ Partial Public Class frmServer
                 Dim sHeader As String
                 sHeader = strHeaderCaption & vbCrLf & " "
                 pageHF.Header.Content.AddRange(New String() {"", sHeader, ""})
-                CType(ps.PreviewFormEx, DevExpress.XtraEditors.XtraForm).Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
+                ps.PreviewFormEx.Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
                 pageHF.Footer.Content.Add("[Page # of Pages #]")
                 pageHF.Footer.Content.Add(Date.Now)
 
                 pl.Component = gdPrint
-                CType(ps.PreviewFormEx, Form).WindowState = FormWindowState.Normal
-                CType(ps.PreviewFormEx, Form).StartPosition = FormStartPosition.CenterScreen
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
-                CType(ps.PreviewFormEx, Form).AutoScroll = False
+                ps.PreviewFormEx.WindowState = FormWindowState.Normal
+                ps.PreviewFormEx.StartPosition = FormStartPosition.CenterScreen
+                ps.PreviewFormEx.PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
+                ps.PreviewFormEx.AutoScroll = False
                 ps.ShowPrintStatusDialog = False
                 ps.ShowMarginsWarning = False
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintControl.ShowPageMargins = False
+                ps.PreviewFormEx.PrintControl.ShowPageMargins = False
                 ps.ExportOptions.PrintPreview.ActionAfterExport = DevExpress.XtraPrinting.ActionAfterExport.AskUser
                 ps.ExportOptions.PrintPreview.ShowOptionsBeforeExport = False
                 compositeLink.PrintingSystem = ps
@@ -673,18 +673,18 @@ Partial Public Class frmServer
                 Dim sHeader As String
                 sHeader = strHeaderCaption & vbCrLf & " "
                 pageHF.Header.Content.AddRange(New String() {"", sHeader, ""})
-                CType(ps.PreviewFormEx, DevExpress.XtraEditors.XtraForm).Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
+                ps.PreviewFormEx.Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
                 pageHF.Footer.Content.Add("[Page # of Pages #]")
                 pageHF.Footer.Content.Add(Date.Now)
 
                 pl.Component = gdPrint
-                CType(ps.PreviewFormEx, Form).WindowState = FormWindowState.Normal
-                CType(ps.PreviewFormEx, Form).StartPosition = FormStartPosition.CenterScreen
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
-                CType(ps.PreviewFormEx, Form).AutoScroll = False
+                ps.PreviewFormEx.WindowState = FormWindowState.Normal
+                ps.PreviewFormEx.StartPosition = FormStartPosition.CenterScreen
+                ps.PreviewFormEx.PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
+                ps.PreviewFormEx.AutoScroll = False
                 ps.ShowPrintStatusDialog = False
                 ps.ShowMarginsWarning = False
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintControl.ShowPageMargins = False
+                ps.PreviewFormEx.PrintControl.ShowPageMargins = False
                 ps.ExportOptions.PrintPreview.ActionAfterExport = DevExpress.XtraPrinting.ActionAfterExport.AskUser
                 ps.ExportOptions.PrintPreview.ShowOptionsBeforeExport = False
                 compositeLink.PrintingSystem = ps
@@ -750,18 +750,18 @@ Partial Public Class frmServer
                 Dim sHeader As String
                 sHeader = strHeaderCaption & vbCrLf & " "
                 pageHF.Header.Content.AddRange(New String() {"", sHeader, ""})
-                CType(ps.PreviewFormEx, DevExpress.XtraEditors.XtraForm).Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
+                ps.PreviewFormEx.Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
                 pageHF.Footer.Content.Add("[Page # of Pages #]")
                 pageHF.Footer.Content.Add(Date.Now)
 
                 pl.Component = gdPrint
-                CType(ps.PreviewFormEx, Form).WindowState = FormWindowState.Normal
-                CType(ps.PreviewFormEx, Form).StartPosition = FormStartPosition.CenterScreen
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
-                CType(ps.PreviewFormEx, Form).AutoScroll = False
+                ps.PreviewFormEx.WindowState = FormWindowState.Normal
+                ps.PreviewFormEx.StartPosition = FormStartPosition.CenterScreen
+                ps.PreviewFormEx.PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
+                ps.PreviewFormEx.AutoScroll = False
                 ps.ShowPrintStatusDialog = False
                 ps.ShowMarginsWarning = False
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintControl.ShowPageMargins = False
+                ps.PreviewFormEx.PrintControl.ShowPageMargins = False
                 ps.ExportOptions.PrintPreview.ActionAfterExport = DevExpress.XtraPrinting.ActionAfterExport.AskUser
                 ps.ExportOptions.PrintPreview.ShowOptionsBeforeExport = False
                 compositeLink.PrintingSystem = ps
@@ -827,18 +827,18 @@ Partial Public Class frmServer
                 Dim sHeader As String
                 sHeader = strHeaderCaption & vbCrLf & " "
                 pageHF.Header.Content.AddRange(New String() {"", sHeader, ""})
-                CType(ps.PreviewFormEx, DevExpress.XtraEditors.XtraForm).Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
+                ps.PreviewFormEx.Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
                 pageHF.Footer.Content.Add("[Page # of Pages #]")
                 pageHF.Footer.Content.Add(Date.Now)
 
                 pl.Component = gdPrint
-                CType(ps.PreviewFormEx, Form).WindowState = FormWindowState.Normal
-                CType(ps.PreviewFormEx, Form).StartPosition = FormStartPosition.CenterScreen
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
-                CType(ps.PreviewFormEx, Form).AutoScroll = False
+                ps.PreviewFormEx.WindowState = FormWindowState.Normal
+                ps.PreviewFormEx.StartPosition = FormStartPosition.CenterScreen
+                ps.PreviewFormEx.PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
+                ps.PreviewFormEx.AutoScroll = False
                 ps.ShowPrintStatusDialog = False
                 ps.ShowMarginsWarning = False
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintControl.ShowPageMargins = False
+                ps.PreviewFormEx.PrintControl.ShowPageMargins = False
                 ps.ExportOptions.PrintPreview.ActionAfterExport = DevExpress.XtraPrinting.ActionAfterExport.AskUser
                 ps.ExportOptions.PrintPreview.ShowOptionsBeforeExport = False
                 compositeLink.PrintingSystem = ps
@@ -872,18 +872,18 @@ Partial Public Class frmServer
                 Dim sHeader As String
                 sHeader = strHeaderCaption & vbCrLf & " "
                 pageHF.Header.Content.AddRange(New String() {"", sHeader, ""})
-                CType(ps.PreviewFormEx, DevExpress.XtraEditors.XtraForm).Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
+                ps.PreviewFormEx.Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
                 pageHF.Footer.Content.Add("[Page # of Pages #]")
                 pageHF.Footer.Content.Add(Date.Now)
 
                 pl.Component = gdPrint
-                CType(ps.PreviewFormEx, Form).WindowState = FormWindowState.Normal
-                CType(ps.PreviewFormEx, Form).StartPosition = FormStartPosition.CenterScreen
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
-                CType(ps.PreviewFormEx, Form).AutoScroll = False
+                ps.PreviewFormEx.WindowState = FormWindowState.Normal
+                ps.PreviewFormEx.StartPosition = FormStartPosition.CenterScreen
+                ps.PreviewFormEx.PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
+                ps.PreviewFormEx.AutoScroll = False
                 ps.ShowPrintStatusDialog = False
                 ps.ShowMarginsWarning = False
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintControl.ShowPageMargins = False
+                ps.PreviewFormEx.PrintControl.ShowPageMargins = False
                 ps.ExportOptions.PrintPreview.ActionAfterExport = DevExpress.XtraPrinting.ActionAfterExport.AskUser
                 ps.ExportOptions.PrintPreview.ShowOptionsBeforeExport = False
                 compositeLink.PrintingSystem = ps
@@ -907,18 +907,18 @@ Partial Public Class frmServer
                 Dim sHeader As String
                 sHeader = strHeaderCaption & vbCrLf & " "
                 pageHF.Header.Content.AddRange(New String() {"", sHeader, ""})
-                CType(ps.PreviewFormEx, DevExpress.XtraEditors.XtraForm).Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
+                ps.PreviewFormEx.Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
                 pageHF.Footer.Content.Add("[Page # of Pages #]")
                 pageHF.Footer.Content.Add(Date.Now)
 
                 pl.Component = gdPrint
-                CType(ps.PreviewFormEx, Form).WindowState = FormWindowState.Normal
-                CType(ps.PreviewFormEx, Form).StartPosition = FormStartPosition.CenterScreen
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
-                CType(ps.PreviewFormEx, Form).AutoScroll = False
+                ps.PreviewFormEx.WindowState = FormWindowState.Normal
+                ps.PreviewFormEx.StartPosition = FormStartPosition.CenterScreen
+                ps.PreviewFormEx.PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
+                ps.PreviewFormEx.AutoScroll = False
                 ps.ShowPrintStatusDialog = False
                 ps.ShowMarginsWarning = False
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintControl.ShowPageMargins = False
+                ps.PreviewFormEx.PrintControl.ShowPageMargins = False
                 ps.ExportOptions.PrintPreview.ActionAfterExport = DevExpress.XtraPrinting.ActionAfterExport.AskUser
                 ps.ExportOptions.PrintPreview.ShowOptionsBeforeExport = False
                 compositeLink.PrintingSystem = ps
@@ -942,18 +942,18 @@ Partial Public Class frmServer
                 Dim sHeader As String
                 sHeader = strHeaderCaption & vbCrLf & " "
                 pageHF.Header.Content.AddRange(New String() {"", sHeader, ""})
-                CType(ps.PreviewFormEx, DevExpress.XtraEditors.XtraForm).Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
+                ps.PreviewFormEx.Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
                 pageHF.Footer.Content.Add("[Page # of Pages #]")
                 pageHF.Footer.Content.Add(Date.Now)
 
                 pl.Component = gdPrint
-                CType(ps.PreviewFormEx, Form).WindowState = FormWindowState.Normal
-                CType(ps.PreviewFormEx, Form).StartPosition = FormStartPosition.CenterScreen
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
-                CType(ps.PreviewFormEx, Form).AutoScroll = False
+                ps.PreviewFormEx.WindowState = FormWindowState.Normal
+                ps.PreviewFormEx.StartPosition = FormStartPosition.CenterScreen
+                ps.PreviewFormEx.PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
+                ps.PreviewFormEx.AutoScroll = False
                 ps.ShowPrintStatusDialog = False
                 ps.ShowMarginsWarning = False
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintControl.ShowPageMargins = False
+                ps.PreviewFormEx.PrintControl.ShowPageMargins = False
                 ps.ExportOptions.PrintPreview.ActionAfterExport = DevExpress.XtraPrinting.ActionAfterExport.AskUser
                 ps.ExportOptions.PrintPreview.ShowOptionsBeforeExport = False
                 compositeLink.PrintingSystem = ps
@@ -978,18 +978,18 @@ Partial Public Class frmServer
                 Dim sHeader As String
                 sHeader = strHeaderCaption & vbCrLf & " "
                 pageHF.Header.Content.AddRange(New String() {"", sHeader, ""})
-                CType(ps.PreviewFormEx, DevExpress.XtraEditors.XtraForm).Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
+                ps.PreviewFormEx.Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
                 pageHF.Footer.Content.Add("[Page # of Pages #]")
                 pageHF.Footer.Content.Add(Date.Now)
 
                 pl.Component = gdPrint
-                CType(ps.PreviewFormEx, Form).WindowState = FormWindowState.Normal
-                CType(ps.PreviewFormEx, Form).StartPosition = FormStartPosition.CenterScreen
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
-                CType(ps.PreviewFormEx, Form).AutoScroll = False
+                ps.PreviewFormEx.WindowState = FormWindowState.Normal
+                ps.PreviewFormEx.StartPosition = FormStartPosition.CenterScreen
+                ps.PreviewFormEx.PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
+                ps.PreviewFormEx.AutoScroll = False
                 ps.ShowPrintStatusDialog = False
                 ps.ShowMarginsWarning = False
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintControl.ShowPageMargins = False
+                ps.PreviewFormEx.PrintControl.ShowPageMargins = False
                 ps.ExportOptions.PrintPreview.ActionAfterExport = DevExpress.XtraPrinting.ActionAfterExport.AskUser
                 ps.ExportOptions.PrintPreview.ShowOptionsBeforeExport = False
                 compositeLink.PrintingSystem = ps
@@ -1014,18 +1014,18 @@ Partial Public Class frmServer
                 Dim sHeader As String
                 sHeader = strHeaderCaption & vbCrLf & " "
                 pageHF.Header.Content.AddRange(New String() {"", sHeader, ""})
-                CType(ps.PreviewFormEx, DevExpress.XtraEditors.XtraForm).Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
+                ps.PreviewFormEx.Text = GalbeRio.ModMain.strDVTitleServer & " - " & strHeaderCaption
                 pageHF.Footer.Content.Add("[Page # of Pages #]")
                 pageHF.Footer.Content.Add(Date.Now)
 
                 pl.Component = gdPrint
-                CType(ps.PreviewFormEx, Form).WindowState = FormWindowState.Normal
-                CType(ps.PreviewFormEx, Form).StartPosition = FormStartPosition.CenterScreen
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
-                CType(ps.PreviewFormEx, Form).AutoScroll = False
+                ps.PreviewFormEx.WindowState = FormWindowState.Normal
+                ps.PreviewFormEx.StartPosition = FormStartPosition.CenterScreen
+                ps.PreviewFormEx.PrintingSystem.SetCommandVisibility(PrintingSystemCommand.PrintDirect, CommandVisibility.None)
+                ps.PreviewFormEx.AutoScroll = False
                 ps.ShowPrintStatusDialog = False
                 ps.ShowMarginsWarning = False
-                CType(ps.PreviewFormEx, DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).PrintControl.ShowPageMargins = False
+                ps.PreviewFormEx.PrintControl.ShowPageMargins = False
                 ps.ExportOptions.PrintPreview.ActionAfterExport = DevExpress.XtraPrinting.ActionAfterExport.AskUser
                 ps.ExportOptions.PrintPreview.ShowOptionsBeforeExport = False
                 compositeLink.PrintingSystem = ps
