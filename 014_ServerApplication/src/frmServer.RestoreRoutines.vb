@@ -395,23 +395,23 @@ Partial Public Class frmServer
     ''' status "RECOLLATION", the result is logged instead of shown as a dialog.
     ''' </summary>
     Sub restoreDBatach(Optional ByVal status As String = "")
-        Dim enddrivecon As System.Data.SqlClient.SqlConnection
+        Dim dbConnection As System.Data.SqlClient.SqlConnection
         Try
             strDocsLocation = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("DocsLocation")
             sqlInstanceName = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("SQLInstanceName")
             ' Uses Windows authentication rather than the SQL logins used for restore.
-            enddrivecon = New System.Data.SqlClient.SqlConnection("Data Source='" & sqlInstanceName & "';Integrated Security=True")
-            enddrivecon.Open()
+            dbConnection = New System.Data.SqlClient.SqlConnection("Data Source='" & sqlInstanceName & "';Integrated Security=True")
+            dbConnection.Open()
             Dim Cmd As New SqlClient.SqlCommand("SELECT COUNT(*) FROM SYS.DATABASES WHERE [NAME] = @DBName")
             ' When DBName is Nothing, "" is matched instead.
             Cmd.Parameters.AddWithValue("@DBName", If(DBName, ""))
-            Cmd.Connection = enddrivecon
+            Cmd.Connection = dbConnection
             If Cmd.ExecuteScalar = 1 Then
                 Cmd.Dispose()
-                enddrivecon.Dispose()
+                dbConnection.Dispose()
                 Exit Sub
             End If
-            Dim srvrconn As New Microsoft.SqlServer.Management.Common.ServerConnection(enddrivecon)
+            Dim srvrconn As New Microsoft.SqlServer.Management.Common.ServerConnection(dbConnection)
             srv = New Microsoft.SqlServer.Management.Smo.Server(srvrconn)
 
             Dim enddrivecol As New Collections.Specialized.StringCollection
@@ -426,7 +426,7 @@ Partial Public Class frmServer
                 enddrivecol.Add(DBFS)
             Else
                 DevExpress.XtraEditors.XtraMessageBox.Show(Message("GN20"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                enddrivecon.Dispose()
+                dbConnection.Dispose()
                 Exit Sub
             End If
 
@@ -436,10 +436,10 @@ Partial Public Class frmServer
             srv.AttachDatabase(DBName, enddrivecol, AttachOptions.RebuildLog)
             If status.ToUpper(Cl_En) = "RECOLLATION" Then WriteLogServer("MELRANEX DATABASE ATTACHED SUCCESSFULLY AFTER CHANGE THE COLLATION")
             Cmd.Dispose()
-            enddrivecon.Dispose()
+            dbConnection.Dispose()
 
         Catch ex As Exception
-            enddrivecon.Dispose()
+            dbConnection.Dispose()
             WriteLogServer(ex.ToString())
             If Show_Error Then MessageBox.Show(ex.ToString())
             If status.ToUpper(Cl_En) = "RECOLLATION" Then
@@ -514,8 +514,8 @@ Partial Public Class frmServer
     Private Sub srvconnection()
 
         Try
-            Dim enddrivecon As New Microsoft.SqlServer.Management.Common.ServerConnection(sqlInstanceName, dbUserName, SApwd)
-            srv = New Microsoft.SqlServer.Management.Smo.Server(enddrivecon)
+            Dim serverConn As New Microsoft.SqlServer.Management.Common.ServerConnection(sqlInstanceName, dbUserName, SApwd)
+            srv = New Microsoft.SqlServer.Management.Smo.Server(serverConn)
 
             If srv.Databases(DBName) IsNot System.DBNull.Value Then
                 srv.KillAllProcesses(DBName)
@@ -525,8 +525,8 @@ Partial Public Class frmServer
         End Try
 
         Try
-            Dim enddrivecon As New Microsoft.SqlServer.Management.Common.ServerConnection(sqlInstanceName, "DVSBSA", DVsa)
-            srv = New Microsoft.SqlServer.Management.Smo.Server(enddrivecon)
+            Dim serverConn As New Microsoft.SqlServer.Management.Common.ServerConnection(sqlInstanceName, "DVSBSA", DVsa)
+            srv = New Microsoft.SqlServer.Management.Smo.Server(serverConn)
             If srv.Databases(DBName) IsNot System.DBNull.Value Then
                 srv.KillAllProcesses(DBName)
             End If
