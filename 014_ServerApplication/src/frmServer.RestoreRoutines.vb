@@ -414,16 +414,16 @@ Partial Public Class frmServer
             Dim srvrconn As New Microsoft.SqlServer.Management.Common.ServerConnection(dbConnection)
             srv = New Microsoft.SqlServer.Management.Smo.Server(srvrconn)
 
-            Dim enddrivecol As New Collections.Specialized.StringCollection
+            Dim attachFiles As New Collections.Specialized.StringCollection
             Dim DBMDF As String = strDocsLocation & "\DB\" & DBName & ".mdf"
             Dim DBLDF As String = strDocsLocation & "\DB\" & DBName & "_log.ldf"
             Dim DBFS As String = strDocsLocation & "\" & FSname
             ' All three parts (mdf, ldf and the FILESTREAM folder) must exist. Otherwise GN20
             ' is shown and nothing is attached.
             If System.IO.File.Exists(DBMDF) And System.IO.File.Exists(DBLDF) And IO.Directory.Exists(DBFS) Then
-                enddrivecol.Add(DBMDF)
-                enddrivecol.Add(DBLDF)
-                enddrivecol.Add(DBFS)
+                attachFiles.Add(DBMDF)
+                attachFiles.Add(DBLDF)
+                attachFiles.Add(DBFS)
             Else
                 DevExpress.XtraEditors.XtraMessageBox.Show(Message("GN20"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 dbConnection.Dispose()
@@ -433,7 +433,7 @@ Partial Public Class frmServer
             Cmd.Dispose()
             Cmd = New SqlClient.SqlCommand
             ' RebuildLog lets the attach create a new log when the listed ldf cannot be used.
-            srv.AttachDatabase(DBName, enddrivecol, AttachOptions.RebuildLog)
+            srv.AttachDatabase(DBName, attachFiles, AttachOptions.RebuildLog)
             If status.ToUpper(Cl_En) = "RECOLLATION" Then WriteLogServer("MELRANEX DATABASE ATTACHED SUCCESSFULLY AFTER CHANGE THE COLLATION")
             Cmd.Dispose()
             dbConnection.Dispose()
