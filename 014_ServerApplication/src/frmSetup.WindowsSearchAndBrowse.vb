@@ -100,14 +100,14 @@ Partial Public Class frmSetup
                 os_bit = 32
             End If
 
-            Dim tmmm As Integer
-            tmmm = Environment.OSVersion.Version.Major
-            Select Case tmmm.ToString
+            Dim osVersionPart As Integer
+            osVersionPart = Environment.OSVersion.Version.Major
+            Select Case osVersionPart.ToString
                 Case "5"
 
-                    tmmm = Environment.OSVersion.Version.Minor
+                    osVersionPart = Environment.OSVersion.Version.Minor
 
-                    Select Case tmmm.ToString
+                    Select Case osVersionPart.ToString
                         Case "0"
                             GoTo NEXT_LINE
 
