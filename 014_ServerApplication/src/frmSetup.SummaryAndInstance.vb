@@ -80,7 +80,7 @@ Partial Public Class frmSetup
         End Try
     End Sub
 
-    Private Sub rgdatabaseInstance_SelectedIndexChanged(sender As Object, e As EventArgs) Handles rgdatabaseMelranexInstance.SelectedIndexChanged
+    Private Sub rgdatabaseMelranexInstance_SelectedIndexChanged(sender As Object, e As EventArgs) Handles rgdatabaseMelranexInstance.SelectedIndexChanged
         Try
             If rgdatabaseMelranexInstance.SelectedIndex = 0 Then
                 ' When the user name equals the machine name (compared in upper case with Cl_En),
