@@ -327,10 +327,10 @@ NEXT_LINE:
 
                 connectionString = GetSQLConnectionStringBuilder(txtInstanceName.Text.Trim(), txtDBUser.Text.Trim(), txtpwd.Text.Trim(), ledatabase.EditValue.ToString().Trim())
 
-                Dim orcl_conn As New SqlConnection(connectionString)
+                Dim sqlConn As New SqlConnection(connectionString)
 
                 Try
-                    orcl_conn.Open()
+                    sqlConn.Open()
                 Catch ex As Exception
                     WriteLogServer(ex.ToString)
                     If show_error Then
@@ -339,14 +339,14 @@ NEXT_LINE:
                     Return False
                 End Try
 
-                If orcl_conn.State = ConnectionState.Open Then
+                If sqlConn.State = ConnectionState.Open Then
                     Dim cmddvdb As New SqlCommand("SELECT COUNT(*) FROM DBO.SYSOBJECTS WHERE XTYPE = 'U'")
-                    cmddvdb.Connection = orcl_conn
+                    cmddvdb.Connection = sqlConn
                     Try
 
                         If cmddvdb.ExecuteScalar > 0 Then
                             cmddvdb = New SqlCommand("SELECT * FROM DBO.SYSOBJECTS WHERE XTYPE = 'U' AND (NAME='CONTAINER' OR NAME='FOLDERSTRUCTURE')")
-                            cmddvdb.Connection = orcl_conn
+                            cmddvdb.Connection = sqlConn
                             Dim daVSDB As New SqlDataAdapter(cmddvdb)
                             daVSDB.Fill(dsdb)
                             If dsdb.Tables(0).Rows.Count = 2 Then
@@ -369,13 +369,13 @@ NEXT_LINE:
                             MessageBox.Show(ex.ToString)
                         End If
                         blnDBExists = False
-                        orcl_conn.Dispose()
+                        sqlConn.Dispose()
                         Return False
                     Finally
                         cmddvdb.Dispose()
                     End Try
                 End If
-                orcl_conn.Dispose()
+                sqlConn.Dispose()
                 ' A database holding other tables (SE20) is no success; frmSetup.PageValidation blocks on it.
                 Return Not blnNotEmptyDb
             End If
