@@ -498,17 +498,17 @@ Partial Module MainModule
             mm = Mid(strdate, 1, 2)
             dd = Mid(strdate, 4, 2)
             yyyy = Mid(strdate, 7, 4)
-            Dim indatevar As DateTime
-            indatevar = New DateTime(yyyy, mm, dd)
-            indatevar = DateAdd(DateInterval.Day, Val(strfreq), indatevar)
+            Dim dueDate As DateTime
+            dueDate = New DateTime(yyyy, mm, dd)
+            dueDate = DateAdd(DateInterval.Day, Val(strfreq), dueDate)
 
             Select Case alertop
                 Case AlertOperation.Insert
                     ' All three operations target the fixed id OP00000001, so there is a single
                     ' optimization alert row.
-                    objDB.cmdExecuteNonQuery("INSERT INTO EMAILALERTFREQUENCY(EMAILALERTID,EMAILALERTNAME,USERID,FREQUENCYTYPE,FREQUENCYDAY,FREQUENCYTIME,DUEDATE,SENDSTATUS,APPLYSUBFDFLG) VALUES ('OP00000001','Optimization Alert','UR0001','DayInterval'," & strfreq & ",'" & Now & "','" & indatevar & "','PENDING',0)", Nothing, Nothing, Nothing, Nothing)
+                    objDB.cmdExecuteNonQuery("INSERT INTO EMAILALERTFREQUENCY(EMAILALERTID,EMAILALERTNAME,USERID,FREQUENCYTYPE,FREQUENCYDAY,FREQUENCYTIME,DUEDATE,SENDSTATUS,APPLYSUBFDFLG) VALUES ('OP00000001','Optimization Alert','UR0001','DayInterval'," & strfreq & ",'" & Now & "','" & dueDate & "','PENDING',0)", Nothing, Nothing, Nothing, Nothing)
                 Case AlertOperation.Update
-                    objDB.cmdExecuteNonQuery("UPDATE EMAILALERTFREQUENCY SET FREQUENCYDAY=" & strfreq & ", FREQUENCYTIME='" & Now & "',DUEDATE='" & indatevar & "' WHERE EMAILALERTID='OP00000001'", Nothing, Nothing, Nothing, Nothing)
+                    objDB.cmdExecuteNonQuery("UPDATE EMAILALERTFREQUENCY SET FREQUENCYDAY=" & strfreq & ", FREQUENCYTIME='" & Now & "',DUEDATE='" & dueDate & "' WHERE EMAILALERTID='OP00000001'", Nothing, Nothing, Nothing, Nothing)
                 Case AlertOperation.Remove
                     objDB.cmdExecuteNonQuery("DELETE FROM EMAILALERTFREQUENCY WHERE EMAILALERTID='OP00000001'", Nothing, Nothing, Nothing, Nothing)
             End Select
