@@ -274,7 +274,7 @@ Partial Public Class frmEmailCaptureRules
         End Try
     End Sub
 
-    Private Sub tcEmailCapture_KeyDown(sender As Object, e As KeyEventArgs) Handles tcCaptureRules.KeyDown
+    Private Sub tcCaptureRules_KeyDown(sender As Object, e As KeyEventArgs) Handles tcCaptureRules.KeyDown
         Try
             ' Control and Tab key presses on the tab control are marked as handled.
             If e.KeyCode = Keys.ControlKey Or e.KeyCode = Keys.Tab Then
