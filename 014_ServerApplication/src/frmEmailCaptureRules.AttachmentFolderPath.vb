@@ -19,7 +19,7 @@ Partial Public Class frmEmailCaptureRules
     ''' folder id and loads the matching document profiles.
     ''' </summary>
     Private Sub btnAttachmentBrowse_LostFocus(sender As System.Object, e As System.EventArgs) Handles btnAttachmentBrowse.LostFocus
-        Dim count As New Integer
+        Dim count As Integer
         Dim currfolder As String
         Dim parentFolder As String
         parentFolder = ""
