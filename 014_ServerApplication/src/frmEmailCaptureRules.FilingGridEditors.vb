@@ -280,7 +280,7 @@ Partial Public Class frmEmailCaptureRules
     ''' Handles the plus and minus picture cells of the attachment grid. The focused column's name
     ''' decides which action runs.
     ''' </summary>
-    Private Sub repbtn_Add_minus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles repbtn_Add_minus_attach.Click
+    Private Sub repbtn_Add_minus_attach_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles repbtn_Add_minus_attach.Click
         Try
             Dim dr As DataRow
             repbtn_Add_minus_attach.NullText = " "
