@@ -105,7 +105,7 @@ Partial Public Class frmAddProperties
 
     End Sub
 
-    Private Sub btnDynDel_Click(sender As Object, e As EventArgs) Handles cmdDynDel.Click
+    Private Sub cmdDynDel_Click(sender As Object, e As EventArgs) Handles cmdDynDel.Click
         'PURPOSE: To delete a static property from the list/remove a filetered property
 
         Dim arrValues As New ArrayList
@@ -147,7 +147,7 @@ Partial Public Class frmAddProperties
         End Try
     End Sub
 
-    Private Sub btnDynDelAll_Click(sender As Object, e As EventArgs) Handles cmdDynDelAll.Click
+    Private Sub cmdDynDelAll_Click(sender As Object, e As EventArgs) Handles cmdDynDelAll.Click
         'PURPOSE: To remove all static property values from the list/remove filters of filtered properties
 
         Try
