@@ -15,7 +15,7 @@ Partial Public Class frmEmailCaptureRules
     ''' rules, emailRule are used without being created here. They must be set before the form
     ''' loads.
     ''' </summary>
-    Private Sub frmEmailCaptureRules_Load_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmEmailCaptureRules_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             LoadApplicationIcon(Me)
             txtRuleName.Select()
