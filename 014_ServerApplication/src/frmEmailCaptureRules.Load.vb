@@ -44,7 +44,7 @@ Partial Public Class frmEmailCaptureRules
             barAttachment.Visibility = DevExpress.XtraBars.BarItemVisibility.Never
             ' A new rule starts with one blank condition row and capture-all checked. The
             ' file-name inputs stay disabled.
-            If (CType(rmode, RuleOpenMode) = RuleOpenMode.ADD) Then
+            If (rmode = RuleOpenMode.ADD) Then
                 r = dt.NewRow
                 dt.Rows.Add(r)
 
@@ -199,7 +199,7 @@ Partial Public Class frmEmailCaptureRules
                     ' The loop only sets blnAdd to False when the ID is found. At most one
                     ' general-profile row is added.
                     For i = 0 To CType(lkpattachmen_fil.Properties.DataSource, DataTable).Rows.Count - 1
-                        If CStr(CType(lkpattachmen_fil.Properties.DataSource, DataTable).Rows(i).Item("PROFILEID").ToString()) = strProfileid_attach Then
+                        If CType(lkpattachmen_fil.Properties.DataSource, DataTable).Rows(i).Item("PROFILEID").ToString() = strProfileid_attach Then
                             blnAdd = False
                         End If
                     Next
@@ -267,7 +267,7 @@ Partial Public Class frmEmailCaptureRules
                     txtFilename.Text = emailRule.EmailFilename.ToString
                     ' EmbedAttachment is converted from its text form. Text that is not a Boolean
                     ' throws and ends the load in the Catch.
-                    ckbEmbededEmail.Checked = CType(emailRule.EmbedAttachment.ToString, Boolean)
+                    ckbEmbededEmail.Checked = emailRule.EmbedAttachment
                     cmbPDF.Checked = True
                     Dim strprofileid As String = ""
                     strorgprofid_email = emailRule.EmailProfileID.ToString
@@ -300,7 +300,7 @@ Partial Public Class frmEmailCaptureRules
                     Dim blnAdd As Boolean
                     blnAdd = True
                     For i = 0 To CType(lkpEmailFiling.Properties.DataSource, DataTable).Rows.Count - 1
-                        If CStr(CType(lkpEmailFiling.Properties.DataSource, DataTable).Rows(i).Item("PROFILEID").ToString()) = strProfileid_email Then
+                        If CType(lkpEmailFiling.Properties.DataSource, DataTable).Rows(i).Item("PROFILEID").ToString() = strProfileid_email Then
                             blnAdd = False
                         End If
                     Next
@@ -407,7 +407,7 @@ Partial Public Class frmEmailCaptureRules
                         lkpprofile.Properties.DropDownRows = 7
                     End If
 
-                    If CType(rmode, RuleOpenMode) = RuleOpenMode.ADD Then
+                    If rmode = RuleOpenMode.ADD Then
                         Dim drFirstProfile() As DataRow = (From row As DataRow In dt_Profile Where row.Item("DEFAULTPROFILE") = "True" And row.Item("PROFILEID") <> "" Select row).ToArray
                         If drFirstProfile.Count > 0 Then
                             Dim strProfile As String = CStr(drFirstProfile(0)("PROFILEID"))
