@@ -286,7 +286,7 @@ Partial Public Class frmEmailCaptureRules
             repbtn_Add_minus_attach.NullText = " "
             repbtn_Add_minus_email.NullText = " "
             Dim gv As DevExpress.XtraGrid.Views.Grid.GridView = gvAttachment_Filing
-            dr = CType(gv.GetFocusedDataRow(), DataRow)
+            dr = gv.GetFocusedDataRow()
             If dr Is Nothing Then
                 Return
             End If
