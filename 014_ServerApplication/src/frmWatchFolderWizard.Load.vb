@@ -19,7 +19,7 @@ Partial Friend Class frmWatchFolderWizard
             ' The hint is set as the field's actual text, so until it is replaced txtfilter.Text
             ' holds the resource string.
             Me.txtfilter.Text = My.Resources.WatchFolder_FileExtension
-            Me.txtfilter.Font = New Font("Verdana", 8.25!, CType(FontStyle.Italic, FontStyle), GraphicsUnit.Point, CType(0, Byte))
+            Me.txtfilter.Font = New Font("Verdana", 8.25!, FontStyle.Italic, GraphicsUnit.Point, CType(0, Byte))
             Me.txtfilter.ForeColor = Color.LightGray
 
             'These are Email properties.
