@@ -40,7 +40,7 @@ Partial Friend Class frmWatchFolderWizard
             lkpProfile.Properties.DataSource = dt
 
             ' Create columns.
-            With CType(lkpProfile.Properties, DevExpress.XtraEditors.Repository.RepositoryItemLookUpEdit)
+            With lkpProfile.Properties
                 .Columns.Add(New LookUpColumnInfo(dt.Columns("PROFILEID").ToString))
                 .Columns.Add(New LookUpColumnInfo(dt.Columns("PROFILENAME").ToString))
                 .DisplayMember = "PROFILENAME"
