@@ -158,22 +158,22 @@ Partial Friend Class frmWatchFolderWizard
                         ' PROPERTYID is added only once.
                         If (Not arrAsstProp.Contains(dr("PROPERTYID"))) Then
                             arrAsstProp.Add(dr("PROPERTYID"))
-                            Dim dtWFProperty As DataRow
-                            dtWFProperty = dsProperty.Tables(0).NewRow()
-                            dtWFProperty("PROPERTYID") = dr("PROPERTYID")
-                            dtWFProperty("DATATYPE") = dr("DATATYPE")
-                            dtWFProperty("PROPERTYNAME") = dr("PROPERTYNAME")
+                            Dim drWFProperty As DataRow
+                            drWFProperty = dsProperty.Tables(0).NewRow()
+                            drWFProperty("PROPERTYID") = dr("PROPERTYID")
+                            drWFProperty("DATATYPE") = dr("DATATYPE")
+                            drWFProperty("PROPERTYNAME") = dr("PROPERTYNAME")
                             ' Date values go through formatdate and keep only the date part. A
                             ' blank date leaves the cell empty.
                             If dr("DATATYPE").ToString().ToUpper(Cl_En) = "DATE" Then
                                 If dr("PROPERTYVALUE").ToString() Is Nothing Or dr("PROPERTYVALUE").ToString().Trim() = "" Then
                                 Else
-                                    dtWFProperty("PROPERTYVALUE") = formatdate(dr("PROPERTYVALUE").ToString().Trim).Date
+                                    drWFProperty("PROPERTYVALUE") = formatdate(dr("PROPERTYVALUE").ToString().Trim).Date
                                 End If
                             Else
-                                dtWFProperty("PROPERTYVALUE") = dr("PROPERTYVALUE")
+                                drWFProperty("PROPERTYVALUE") = dr("PROPERTYVALUE")
                             End If
-                            dsProperty.Tables(0).Rows.Add(dtWFProperty)
+                            dsProperty.Tables(0).Rows.Add(drWFProperty)
                             ' Accepting the loaded rows lets later grid edits show up as changes
                             ' rather than as new rows.
                             dsProperty.Tables(0).AcceptChanges()
