@@ -236,7 +236,7 @@ Partial Friend Class frmWatchFolderWizard
             If Not cmbFieldNames.EditValue Is Nothing AndAlso ds_sampleindex.Tables.Count > 0 Then
                 ' Only the first row of the sample index file is read, and the selected field's
                 ' value is treated as a file path.
-                Dim dr As String = ds_sampleindex.Tables(0).Rows(0).Item(cmbFieldNames.EditValue).ToString()
+                Dim strSamplePath As String = ds_sampleindex.Tables(0).Rows(0).Item(cmbFieldNames.EditValue).ToString()
                 Dim strwatchfolder As String = txtwatchfolderpath.Text.Trim
                 ' A mapped drive path is rewritten to UNC so it can match UNC paths in the index
                 ' data. For example, "Z:\Scans" becomes the UNC root of "Z:" plus "\Scans". The
@@ -254,23 +254,23 @@ Partial Friend Class frmWatchFolderWizard
                 ' The captured root is found in this order: the full watch folder path, then its
                 ' last folder name, then the first immediate subfolder whose name appears in the
                 ' value, then the value's own directory. All matches are case-sensitive.
-                If dr.Contains(strwatchfolder) Then
+                If strSamplePath.Contains(strwatchfolder) Then
                     strcommonpath = strwatchfolder
                 Else
                     Dim fname As String = System.IO.Path.GetFileName(strwatchfolder)
                     ' When the path has no last segment, the watch folder itself becomes the
                     ' captured root.
                     If fname <> "" Then
-                        If dr.Contains(fname) Then
+                        If strSamplePath.Contains(fname) Then
                             ' For example, watch folder "\\srv\share\Inbox" and value
                             ' "D:\Export\Inbox\a.tif" give "D:\Export\Inbox". A whole folder
                             ' segment is preferred, so a longer name earlier in the path, like
                             ' "Inboxes", does not match first.
-                            Dim segidx As Integer = dr.IndexOf("\" & fname & "\")
+                            Dim segidx As Integer = strSamplePath.IndexOf("\" & fname & "\")
                             If segidx >= 0 Then
-                                strcommonpath = dr.Substring(0, segidx + 1 + fname.Length)
+                                strcommonpath = strSamplePath.Substring(0, segidx + 1 + fname.Length)
                             Else
-                                strcommonpath = dr.Substring(0, dr.IndexOf(fname) + fname.Length)
+                                strcommonpath = strSamplePath.Substring(0, strSamplePath.IndexOf(fname) + fname.Length)
                             End If
                         Else
                             Dim di As New IO.DirectoryInfo(strwatchfolder)
@@ -278,13 +278,13 @@ Partial Friend Class frmWatchFolderWizard
                             ' The handler below logs it and leaves txtcapturedpath unchanged.
                             Dim aryDi As IO.DirectoryInfo() = di.GetDirectories("*.*", SearchOption.TopDirectoryOnly)
                             For Each diTemp As System.IO.DirectoryInfo In aryDi
-                                If dr.Contains(diTemp.Name) Then
-                                    strcommonpath = dr.Substring(0, dr.IndexOf(diTemp.Name) + diTemp.Name.Length)
+                                If strSamplePath.Contains(diTemp.Name) Then
+                                    strcommonpath = strSamplePath.Substring(0, strSamplePath.IndexOf(diTemp.Name) + diTemp.Name.Length)
                                     Exit For
                                 End If
                             Next
                             If strcommonpath = "" Then
-                                strcommonpath = System.IO.Path.GetDirectoryName(dr)
+                                strcommonpath = System.IO.Path.GetDirectoryName(strSamplePath)
                             End If
                         End If
                     Else
