@@ -136,8 +136,7 @@ Partial Public Class frmEmailCaptureRules
                 ' path.
                 Dim folderPath As String = attachFolderId.Split("\").Last.ToString
 
-                Dim adap = folderPath
-                Dim ds As String = Path.GetFileName(adap)
+                Dim ds As String = Path.GetFileName(folderPath)
                 fillLookupdata(ds, lkpattachmen_fil)
 
                 Dim Dt As DataTable = lkpattachmen_fil.Properties.DataSource
