@@ -136,8 +136,8 @@ Partial Public Class frmEmailCaptureRules
                 ' path.
                 Dim folderPath As String = attachFolderId.Split("\").Last.ToString
 
-                Dim ds As String = Path.GetFileName(folderPath)
-                fillLookupdata(ds, lkpattachmen_fil)
+                Dim folderName As String = Path.GetFileName(folderPath)
+                fillLookupdata(folderName, lkpattachmen_fil)
 
                 Dim Dt As DataTable = lkpattachmen_fil.Properties.DataSource
                 Dim Isexist As Boolean = False
