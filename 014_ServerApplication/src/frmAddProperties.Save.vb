@@ -133,13 +133,13 @@ Partial Public Class frmAddProperties
                                     ' Fixed digits 4 give "###0": optional digits, then one
                                     ' required digit. With symbol "$" and 2 decimals the mask is
                                     ' "$###0.00".
-                                    intdigit = Convert.ToString("".PadLeft(spnFixedDigit.Value - 1, "#")) + "0"
+                                    intdigit = "".PadLeft(spnFixedDigit.Value - 1, "#") + "0"
                                 End If
                                 Dim declength As String = ""
                                 If spnDecimal.Value = 1 Then
                                     declength = "0"
                                 ElseIf spnDecimal.Value > 1 Then
-                                    declength = Convert.ToString("".PadLeft(spnDecimal.Value, "0"))
+                                    declength = "".PadLeft(spnDecimal.Value, "0")
                                 End If
                                 ' With no decimals the point is left out, as in "$###0".
                                 If spnDecimal.Value = 0 Then
@@ -165,7 +165,7 @@ Partial Public Class frmAddProperties
                             ElseIf CmbNumericMasks.SelectedItem.ToString.ToUpper(Cl_En) = "PERCENT" Then
                                 ' Percent always allows up to three integer digits. 0 decimals
                                 ' give "##0%" and 2 decimals give "##0.00%".
-                                Dim intdigit As String = Convert.ToString("".PadLeft(2, "#")) + "0"
+                                Dim intdigit As String = "".PadLeft(2, "#") + "0"
                                 Dim spnlmt As String
 
                                 If spnDecimal.Value = 0 Then
@@ -175,7 +175,7 @@ Partial Public Class frmAddProperties
                                     spnlmt = "0"
                                     maskvalue = intdigit + "." + spnlmt + "%"
                                 Else
-                                    spnlmt = Convert.ToString("".PadLeft(spnDecimal.Value, "0"))
+                                    spnlmt = "".PadLeft(spnDecimal.Value, "0")
                                     maskvalue = intdigit + "." + spnlmt + "%"
                                 End If
                             End If
@@ -406,13 +406,13 @@ Partial Public Class frmAddProperties
                                 If spnFixedDigit.Value = 1 Then
                                     intdigit = "0"
                                 ElseIf spnFixedDigit.Value > 1 Then
-                                    intdigit = Convert.ToString("".PadLeft(spnFixedDigit.Value - 1, "#")) + "0"
+                                    intdigit = "".PadLeft(spnFixedDigit.Value - 1, "#") + "0"
                                 End If
                                 Dim declength As String = ""
                                 If spnDecimal.Value = 1 Then
                                     declength = "0"
                                 ElseIf spnDecimal.Value > 1 Then
-                                    declength = Convert.ToString("".PadLeft(spnDecimal.Value, "0"))
+                                    declength = "".PadLeft(spnDecimal.Value, "0")
                                 End If
                                 If spnDecimal.Value = 0 Then
                                     maskvalue = txtcurrencysymb.Text + intdigit
@@ -437,8 +437,8 @@ Partial Public Class frmAddProperties
                             ElseIf CmbNumericMasks.SelectedItem.ToString.ToUpper(Cl_En) = "PERCENT" Then
                                 ' Percent always allows up to three integer digits. 2 decimals
                                 ' give "##0.00%".
-                                Dim intdigit As String = Convert.ToString("".PadLeft(2, "#")) + "0"
-                                Dim declength As String = Convert.ToString("".PadLeft(spnDecimal.Value, "0"))
+                                Dim intdigit As String = "".PadLeft(2, "#") + "0"
+                                Dim declength As String = "".PadLeft(spnDecimal.Value, "0")
                                 If spnDecimal.Value = 0 Then
                                     maskvalue = intdigit + "%"
                                 Else
