@@ -22,15 +22,15 @@ Partial Friend Class frmWatchFolderWizard
         Try
             Dim strDrive As String
             Dim strData As StringBuilder
-            Dim lngLen As Integer
+            Dim intLen As Integer
             ' This is both the builder capacity and the size given to the call, so the two must
             ' stay equal.
-            lngLen = 255
-            strData = New StringBuilder(lngLen)
+            intLen = 255
+            strData = New StringBuilder(intLen)
             ' Only the drive part is looked up, e.g. "Z:\Scans\In" becomes "Z:".
             strDrive = Strings.Left(strPath, 2)
 
-            strDrive = WNetGetConnection(strDrive, strData, lngLen)
+            strDrive = WNetGetConnection(strDrive, strData, intLen)
 
             Select Case strDrive
                 Case ERROR_BAD_DEVICE, ERROR_CONNECTION_UNAVAIL, ERROR_EXTENDED_ERROR, ERROR_MORE_DATA, ERROR_NOT_SUPPORTED, ERROR_NO_NET_OR_BAD_PATH, ERROR_NO_NETWORK, ERROR_NOT_CONNECTED
