@@ -27,22 +27,22 @@ Partial Class frmWatchFolderWizard
     Private Sub HypStaticValues_Click(sender As Object, e As EventArgs) Handles HypStaticValues.Click
         focused_control = Nothing
         Try
-            Dim prcawtr As String = ""
+            Dim strProfileId As String = ""
 
             Dim frm_prp As frmInsertProperties_ADV
             ' Before any value is stored the dialog opens without values. Afterwards it receives
             ' dsProperty so the current values can be edited.
             If blnstatic_prpset = False Then
-                ' prcawtr stays empty when no profile is selected.
+                ' strProfileId stays empty when no profile is selected.
                 If lkpProfile.EditValue <> "-1" And Not lkpProfile.EditValue Is Nothing Then
-                    prcawtr = CType(lkpProfile.EditValue, String)
+                    strProfileId = CType(lkpProfile.EditValue, String)
                 End If
-                frm_prp = New frmInsertProperties_ADV(prcawtr)
+                frm_prp = New frmInsertProperties_ADV(strProfileId)
             Else
                 If lkpProfile.EditValue <> "-1" And Not lkpProfile.EditValue Is Nothing Then
-                    prcawtr = CType(lkpProfile.EditValue, String)
+                    strProfileId = CType(lkpProfile.EditValue, String)
                 End If
-                frm_prp = New frmInsertProperties_ADV(dsProperty, prcawtr)
+                frm_prp = New frmInsertProperties_ADV(dsProperty, strProfileId)
             End If
             If frm_prp.ShowDialog() = DialogResult.OK Then
                 Dim chgdval As String
