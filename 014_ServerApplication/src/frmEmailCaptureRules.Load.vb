@@ -64,7 +64,7 @@ Partial Public Class frmEmailCaptureRules
 
             Else
                 txtRuleName.Text = emailRule.RuleName
-                ruleName_1 = txtRuleName.Text.Trim
+                originalRuleName = txtRuleName.Text.Trim
                 txtRuleDesc.Text = emailRule.RuleDesc
                 ckbCaptureAll.Checked = emailRule.CaptureAll
                 ' When capture-all is set, no condition rows are loaded and rows cannot be added

@@ -109,7 +109,7 @@ Partial Public Class frmEmailCaptureRules
                     ' When editing, the uniqueness check runs only if the name differs from the
                     ' one the rule was opened with. Keeping the same name is not a duplicate of
                     ' itself.
-                    If ruleName_1 <> txtRuleName.Text.Trim Then
+                    If originalRuleName <> txtRuleName.Text.Trim Then
                         For intRule As Integer = 0 To listOFRules.Count - 1
                             If listOFRules(intRule).RuleName = txtRuleName.Text.Trim Then
                                 XtraMessageBox.Show(Message("EMR2"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)

@@ -60,7 +60,7 @@ Partial Class frmEmailCaptureRules
     ''' Added for Jira#IMR-175 - Issue in email capturing rules
     ''' </summary>
     ''' <remarks></remarks>
-    Dim ruleName_1 As String
+    Dim originalRuleName As String
 
 
     ''' <summary>
