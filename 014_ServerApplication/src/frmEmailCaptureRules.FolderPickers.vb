@@ -147,50 +147,50 @@ Partial Public Class frmEmailCaptureRules
                 End If
 
                 'filing for atctahment....
-                Dim dtProperty_5 As DataTable
-                Dim profilenameExist6 As Boolean
-                Dim newRow6 As DataRow
-                Dim final_profileid6 As String
+                Dim dtProperty As DataTable
+                Dim profilenameExist As Boolean
+                Dim newRow As DataRow
+                Dim final_profileid As String
 
                 ' A new rule always reloads the chosen folder's profiles and preselects the email
                 ' profile.
                 If rmode = RuleOpenMode.ADD Then
 
                     fillLookupdata(Path.GetFileName(pathEmail), lkpattachmen_fil)
-                    dtProperty_5 = CType(lkpattachmen_fil.Properties.DataSource, DataTable)
-                    profilenameExist6 = False
+                    dtProperty = CType(lkpattachmen_fil.Properties.DataSource, DataTable)
+                    profilenameExist = False
 
-                    For i = 0 To dtProperty_5.Rows.Count - 1
-                        If dtProperty_5.Rows(i)("PROFILENAME") = My.Resources.EmailCapture_EmailProfile Then
-                            profilenameExist6 = True
+                    For i = 0 To dtProperty.Rows.Count - 1
+                        If dtProperty.Rows(i)("PROFILENAME") = My.Resources.EmailCapture_EmailProfile Then
+                            profilenameExist = True
                             Exit For
                         End If
                     Next
 
-                    If profilenameExist6 = False Then
-                        newRow6 = dtProperty_5.NewRow()
+                    If profilenameExist = False Then
+                        newRow = dtProperty.NewRow()
                         ' The email profile is missing from this folder's list. Its ID is looked
                         ' up by name and the row is added only to the lookup's table so it can be
                         ' selected. Single quotes in the name are doubled for the SQL literal.
-                        newRow6("PROFILEID") = objDB.cmdExecuteScalar("SELECT PROFILEID FROM PROFILE WHERE PROFILENAME ='" & My.Resources.EmailCapture_EmailProfile.Replace("'", "''") & " '", False)
-                        newRow6("DEFAULTPROFILE") = False
-                        newRow6("PROFILENAME") = My.Resources.EmailCapture_EmailProfile
-                        newRow6("PROFILEDESC") = "General Email Attributes"
-                        dtProperty_5.Rows.Add(newRow6)
+                        newRow("PROFILEID") = objDB.cmdExecuteScalar("SELECT PROFILEID FROM PROFILE WHERE PROFILENAME ='" & My.Resources.EmailCapture_EmailProfile.Replace("'", "''") & " '", False)
+                        newRow("DEFAULTPROFILE") = False
+                        newRow("PROFILENAME") = My.Resources.EmailCapture_EmailProfile
+                        newRow("PROFILEDESC") = "General Email Attributes"
+                        dtProperty.Rows.Add(newRow)
                     End If
 
-                    Dim atachmentcriteria6 = From psProperty In dtProperty_5
+                    Dim attachmentcriteria = From psProperty In dtProperty
                                             Where psProperty.Item("PROFILENAME") = My.Resources.EmailCapture_EmailProfile
                                             Select psProperty
 
                     ' A match normally exists after the row added above. An empty ID leaves the
                     ' lookup with no selection.
-                    If atachmentcriteria6.Count > 0 Then
-                        final_profileid6 = atachmentcriteria6.First.Item("PROFILEID")
+                    If attachmentcriteria.Count > 0 Then
+                        final_profileid = attachmentcriteria.First.Item("PROFILEID")
                     Else
-                        final_profileid6 = ""
+                        final_profileid = ""
                     End If
-                    lkpattachmen_fil.EditValue = final_profileid6 ' set combo values after assign all value in combo
+                    lkpattachmen_fil.EditValue = final_profileid ' set combo values after assign all value in combo
 
                 Else
 
@@ -205,39 +205,39 @@ Partial Public Class frmEmailCaptureRules
                     Else
                         fillLookupdata(Path.GetFileName(pathEmail), lkpattachmen_fil)
 
-                        dtProperty_5 = CType(lkpattachmen_fil.Properties.DataSource, DataTable)
-                        profilenameExist6 = False
+                        dtProperty = CType(lkpattachmen_fil.Properties.DataSource, DataTable)
+                        profilenameExist = False
 
-                        For i = 0 To dtProperty_5.Rows.Count - 1
-                            If dtProperty_5.Rows(i)("PROFILENAME") = My.Resources.EmailCapture_EmailProfile Then
-                                profilenameExist6 = True
+                        For i = 0 To dtProperty.Rows.Count - 1
+                            If dtProperty.Rows(i)("PROFILENAME") = My.Resources.EmailCapture_EmailProfile Then
+                                profilenameExist = True
                                 Exit For
                             End If
                         Next
 
-                        If profilenameExist6 = False Then
-                            newRow6 = dtProperty_5.NewRow()
-                            newRow6("PROFILEID") = objDB.cmdExecuteScalar("SELECT PROFILEID FROM PROFILE WHERE PROFILENAME ='" & My.Resources.EmailCapture_EmailProfile.Replace("'", "''") & " '", False)
-                            newRow6("DEFAULTPROFILE") = False
-                            newRow6("PROFILENAME") = My.Resources.EmailCapture_EmailProfile
-                            newRow6("PROFILEDESC") = "General Email Attributes"
-                            dtProperty_5.Rows.Add(newRow6)
+                        If profilenameExist = False Then
+                            newRow = dtProperty.NewRow()
+                            newRow("PROFILEID") = objDB.cmdExecuteScalar("SELECT PROFILEID FROM PROFILE WHERE PROFILENAME ='" & My.Resources.EmailCapture_EmailProfile.Replace("'", "''") & " '", False)
+                            newRow("DEFAULTPROFILE") = False
+                            newRow("PROFILENAME") = My.Resources.EmailCapture_EmailProfile
+                            newRow("PROFILEDESC") = "General Email Attributes"
+                            dtProperty.Rows.Add(newRow)
                         End If
 
-                        Dim atachmentcriteria6 = From psProperty In dtProperty_5
+                        Dim attachmentcriteria = From psProperty In dtProperty
                                                 Where psProperty.Item("PROFILENAME") = My.Resources.EmailCapture_EmailProfile
                                                 Select psProperty
 
-                        If atachmentcriteria6.Count > 0 Then
-                            final_profileid6 = atachmentcriteria6.First.Item("PROFILEID")
+                        If attachmentcriteria.Count > 0 Then
+                            final_profileid = attachmentcriteria.First.Item("PROFILEID")
                         Else
-                            final_profileid6 = ""
+                            final_profileid = ""
                         End If
 
                         ' Clearing first makes the next assignment a real change even when the new
                         ' profile ID equals the current one.
                         lkpattachmen_fil.EditValue = Nothing ' set combo values after assign all value in combo
-                        lkpattachmen_fil.EditValue = final_profileid6 ' set combo values after assign all value in combo
+                        lkpattachmen_fil.EditValue = final_profileid ' set combo values after assign all value in combo
                     End If
 
                 End If
