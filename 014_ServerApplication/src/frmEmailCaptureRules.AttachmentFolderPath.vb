@@ -167,8 +167,7 @@ Partial Public Class frmEmailCaptureRules
                 End If
                 ' A new rule preselects the email profile, or an empty value when none is found.
                 If rmode = RuleOpenMode.ADD Then
-                    Dim query As DataTable = Dt
-                    Dim result = (From n In query
+                    Dim result = (From n In Dt
                                   Where n("PROFILENAME") = My.Resources.EmailCapture_EmailProfile.Replace("'", "''")).Select(Function(n) n)
                     Dim proId As String
                     If result.Count > 0 Then
@@ -193,8 +192,7 @@ Partial Public Class frmEmailCaptureRules
                         End If
                     Next
                     If Not Isexist1 Then
-                        Dim query As DataTable = Dt
-                        Dim result = (From n In query
+                        Dim result = (From n In Dt
                                       Where n("DEFAULTPROFILE") = "True" And n("PROFILEID") <> ""
                                       ).Select(Function(n) n)
                         Dim proId As String
