@@ -345,12 +345,12 @@ Partial Public Class frmEmailCaptureRules
 
             ' Only rows of the email profile get the placeholder values. Other profiles keep their
             ' database defaults.
-            Dim select_1 = From row In dt.AsEnumerable
+            Dim emailProfileRows = From row In dt.AsEnumerable
                  Where row("PROFILENAME") = My.Resources.Resources.EmailCapture_EmailProfile
                  Select row
 
-            If select_1.Count > 0 Then
-                For Each dr As DataRow In select_1
+            If emailProfileRows.Count > 0 Then
+                For Each dr As DataRow In emailProfileRows
                     If dr("PROPERTYNAME") = My.Resources.Resources.Criteria_From_Name Then dr("PROPERTYVALUE") = "<<From Name>>"
                     If dr("PROPERTYNAME") = My.Resources.Resources.Criteria_From_Email Then dr("PROPERTYVALUE") = "<<From Email>>"
                     If dr("PROPERTYNAME") = My.Resources.Resources.Criteria_To_Email Then dr("PROPERTYVALUE") = "<<To>>"
