@@ -31,10 +31,10 @@ Partial Public Class frmEmailCaptureRules
                 repCriteria.TextEditStyle = DevExpress.XtraEditors.Controls.TextEditStyles.HideTextEditor
 
 
-                Dim dr_Subject As DataRow = dt_Criteria.NewRow()
-                dr_Subject(0) = "From Name"
-                dr_Subject(1) = My.Resources.Criteria_From_Name
-                dt_Criteria.Rows.Add(dr_Subject)
+                Dim dr_FromName As DataRow = dt_Criteria.NewRow()
+                dr_FromName(0) = "From Name"
+                dr_FromName(1) = My.Resources.Criteria_From_Name
+                dt_Criteria.Rows.Add(dr_FromName)
 
                 Dim dr_From As DataRow = dt_Criteria.NewRow()
                 dr_From(0) = "From Email"
@@ -52,10 +52,10 @@ Partial Public Class frmEmailCaptureRules
                 dr_Cc(1) = My.Resources.Criteria_Cc
                 dt_Criteria.Rows.Add(dr_Cc)
 
-                Dim dr_subject_1 As DataRow = dt_Criteria.NewRow()
-                dr_subject_1(0) = "Subject"
-                dr_subject_1(1) = My.Resources.Criteria_Subject
-                dt_Criteria.Rows.Add(dr_subject_1)
+                Dim dr_Subject As DataRow = dt_Criteria.NewRow()
+                dr_Subject(0) = "Subject"
+                dr_Subject(1) = My.Resources.Criteria_Subject
+                dt_Criteria.Rows.Add(dr_Subject)
 
                 Dim dr_body As DataRow = dt_Criteria.NewRow()
                 dr_body(0) = "Body"
