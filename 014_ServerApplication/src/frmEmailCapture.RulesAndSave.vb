@@ -75,21 +75,21 @@ Partial Public Class frmEmailCapture
 
 
                         ' strOAuth2Data is JSON holding at least access_token and refresh_token.
-                        Dim ta As New Chilkat.JsonObject
-                        ta.Load(strOAuth2Data)
-                        ta.EmitCompact = False
+                        Dim jsonToken As New Chilkat.JsonObject
+                        jsonToken.Load(strOAuth2Data)
+                        jsonToken.EmitCompact = False
 
                         ' A failed login is treated as an expired access token, and the refresh
                         ' token is used to get a new one.
-                        If imap.Login(txtUserName.Text.Trim(), ta.StringOf("access_token")) = False Then
-                            Dim crt As New Chilkat.OAuth2
-                            crt.TokenEndpoint = "https://login.microsoftonline.com/common/oauth2/v2.0/token"
-                            crt.ClientId = GalbeRio.SMTPSettings.AppClientID
-                            crt.ClientSecret = GalbeRio.SMTPSettings.AppClientPswd
-                            crt.RefreshToken = ta.StringOf("refresh_token")
-                            Dim fchk As Boolean = crt.RefreshAccessToken()
+                        If imap.Login(txtUserName.Text.Trim(), jsonToken.StringOf("access_token")) = False Then
+                            Dim oauth2 As New Chilkat.OAuth2
+                            oauth2.TokenEndpoint = "https://login.microsoftonline.com/common/oauth2/v2.0/token"
+                            oauth2.ClientId = GalbeRio.SMTPSettings.AppClientID
+                            oauth2.ClientSecret = GalbeRio.SMTPSettings.AppClientPswd
+                            oauth2.RefreshToken = jsonToken.StringOf("refresh_token")
+                            Dim fchk As Boolean = oauth2.RefreshAccessToken()
                             If fchk = False Then
-                                WriteLogServer(crt.LastErrorText)
+                                WriteLogServer(oauth2.LastErrorText)
                                 ' Clearing the flag is saved as OAUTH2CONNECTED and stops later
                                 ' listing attempts until the user signs in again.
                                 blnOAuth2Connected = False
@@ -100,10 +100,10 @@ Partial Public Class frmEmailCapture
                             End If
                             ' Both tokens are written back because the token endpoint may issue a
                             ' new refresh token along with the access token.
-                            ta.UpdateString("access_token", crt.AccessToken)
-                            ta.UpdateString("refresh_token", crt.RefreshToken)
-                            strOAuth2Data = ta.Emit()
-                            If imap.Login(txtUserName.Text.Trim(), crt.AccessToken) = False Then
+                            jsonToken.UpdateString("access_token", oauth2.AccessToken)
+                            jsonToken.UpdateString("refresh_token", oauth2.RefreshToken)
+                            strOAuth2Data = jsonToken.Emit()
+                            If imap.Login(txtUserName.Text.Trim(), oauth2.AccessToken) = False Then
                                 WriteLogServer(imap.LastErrorText)
                                 imap.Disconnect()
                                 imap.Dispose()
