@@ -255,32 +255,32 @@ Partial Friend Class frmWatchFolderWizard
             If txtfilter.Text.Trim <> "" And Not txtfilter.Text = My.Resources.WatchFolder_FileExtension Then
 
                 Dim this_split_values() = txtfilter.Text.Trim.Split(",")
-                Dim str1 = ""
+                Dim strExtensionList = ""
                 Dim this_value As String
                 For Each this_value In this_split_values
                     this_value = this_value.Trim
                     If this_value <> "" And Not this_value = "." Then
                         If this_value.StartsWith(".") Then
-                            If str1 = "" Then
-                                str1 = this_value & ","
+                            If strExtensionList = "" Then
+                                strExtensionList = this_value & ","
                             Else
-                                str1 = str1 & this_value & ","
+                                strExtensionList = strExtensionList & this_value & ","
                             End If
                         Else
-                            If str1 = "" Then
-                                str1 = "." & this_value & ","
+                            If strExtensionList = "" Then
+                                strExtensionList = "." & this_value & ","
                             Else
-                                str1 = str1 & "." & this_value & ","
+                                strExtensionList = strExtensionList & "." & this_value & ","
                             End If
                         End If
                     End If
                 Next
                 ' Every kept entry appends a trailing comma, so the last one is cut off here. If
                 ' nothing was kept, the box becomes empty.
-                If str1.EndsWith(",") Then
-                    txtfilter.Text = str1.Substring(0, str1.Length - 1)
+                If strExtensionList.EndsWith(",") Then
+                    txtfilter.Text = strExtensionList.Substring(0, strExtensionList.Length - 1)
                 Else
-                    txtfilter.Text = str1
+                    txtfilter.Text = strExtensionList
                 End If
 
             End If
