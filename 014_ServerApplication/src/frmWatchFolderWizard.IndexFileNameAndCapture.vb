@@ -85,8 +85,8 @@ Partial Friend Class frmWatchFolderWizard
             ' "Foldername", so the angle brackets don't trip the invalid-character test. Short
             ' tokens like "*" are checked whole.
             If str.Length > 4 Then
-                Dim str1 As String = str.Substring(2, str.Length - 4)
-                If Checkstring(str1, "/\:?|<>""") OrElse str.Trim().StartsWith(".") Then
+                Dim strTokenInner As String = str.Substring(2, str.Length - 4)
+                If Checkstring(strTokenInner, "/\:?|<>""") OrElse str.Trim().StartsWith(".") Then
                     DevExpress.XtraEditors.XtraMessageBox.Show(Message("WF11"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Function
                 Else
