@@ -1,4 +1,0 @@
-Partial Class obveFen
-    Inherits System.Windows.Forms.UserControl
-
-End Class
