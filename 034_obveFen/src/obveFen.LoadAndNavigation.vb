@@ -348,7 +348,7 @@ Partial Public Class obveFen
 
     End Sub
 
-    Private Sub SimpleButton2_Click(sender As Object, e As EventArgs) Handles btnPrevious.Click
+    Private Sub btnPrevious_Click(sender As Object, e As EventArgs) Handles btnPrevious.Click
         Try
             tpEmailSetup.SelectedTabPage = tpRuleConfig
 
