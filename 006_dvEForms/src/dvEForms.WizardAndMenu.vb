@@ -124,7 +124,7 @@ Partial Public Class dvEForms
         Next
     End Function
 #End Region
-    Private Sub SimpleButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowseWordFile.Click
+    Private Sub btnBrowseWordFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowseWordFile.Click
         Try
 
             fdWordTemplate.Filter = "Word files|*.doc;*.docx|Excel files|*.xls;*.xlsx"
