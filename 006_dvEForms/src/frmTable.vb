@@ -65,7 +65,7 @@ Public Class frmTable
         End Try
     End Sub
 
-    Private Sub SimpleButton2_Click(sender As System.Object, e As System.EventArgs) Handles btnOK.Click
+    Private Sub btnOK_Click(sender As System.Object, e As System.EventArgs) Handles btnOK.Click
         Try
             ' The checks run in this order: name, columns, rows, then zero columns. Each failure
             ' refocuses its box and returns, so the dialog stays open.
