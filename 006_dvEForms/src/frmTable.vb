@@ -175,7 +175,7 @@ Public Class frmTable
     End Sub
 
 
-    Private Sub SimpleButton3_Click(sender As System.Object, e As System.EventArgs) Handles btnCancel.Click
+    Private Sub btnCancel_Click(sender As System.Object, e As System.EventArgs) Handles btnCancel.Click
         Try
             Me.DialogResult = DialogResult.Cancel
         Catch ex As Exception
