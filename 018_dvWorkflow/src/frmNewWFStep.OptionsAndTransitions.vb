@@ -186,7 +186,7 @@ Partial Public Class frmNewWFStep
     Private Sub btnDelStepTrans_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelStepTrans.Click
         Try
             If gvTransition.SelectedRowsCount > 0 Then
-                If XtraMessageBox.Show(Me, String.Format(DirectCast(Message("W26"), String), My.Resources.Transition), ModMain.strDVTitleServer, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
+                If XtraMessageBox.Show(Me, String.Format(Message("W26"), My.Resources.Transition), ModMain.strDVTitleServer, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
                     Dim mylist As List(Of WFStepTransitions) = TryCast(gdTransition.DataSource, List(Of WFStepTransitions))
                     Dim objWFStepTransitions As WFStepTransitions = mylist.Item(gvTransition.ViewRowHandleToDataSourceIndex(gvTransition.FocusedRowHandle))
                     For Each WS As WFSteps In objWF.Steps
