@@ -376,7 +376,7 @@ Partial Public Class obveFen
                 ' A shortcut is replaced by its target. GetPath's result is split at the first
                 ' ">": the part before becomes the id path with a leading "\", the part after
                 ' becomes the name path.
-                If CType(objOpenVault.arrNamePath(i).ToString.ToUpper(Cl), String).EndsWith(".LNK") Then
+                If objOpenVault.arrNamePath(i).ToString.ToUpper(Cl).EndsWith(".LNK") Then
                     strFilename = CStr(objDB.cmdExecuteScalar("SELECT LINKTO FROM CONTAINER WHERE FILEID='" & strFilename.Replace("'", "''") & "'", False))
                     strExists = GetPath(strFilename, "N")
                     objOpenVault.arrNamePath(i) = strExists.Substring(strExists.IndexOf(">") + 1)
