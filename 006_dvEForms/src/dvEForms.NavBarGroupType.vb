@@ -44,9 +44,9 @@ Partial Public Class dvEForms
             ' The first WriteLogError argument picks the side: 0 for client, 1 for server. Any
             ' other ControlUseAt value logs nothing.
             If ControlUseAt = UseAt.Client Then
-                WriteLogError(0, ex)
+                WriteLogError(LogLocation.Client, ex)
             ElseIf ControlUseAt = UseAt.Server Then
-                WriteLogError(1, ex)
+                WriteLogError(LogLocation.Server, ex)
             End If
             ' The full exception text is shown only when show_error is set.
             If show_error = True Then
