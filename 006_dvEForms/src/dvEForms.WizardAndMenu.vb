@@ -79,8 +79,8 @@ Partial Public Class dvEForms
                             t.SelectedText = t.SelectedText.Replace(t.SelectedText, "<<" & e.Item.Caption & ">>")
                             SpreadsheetControl1.CloseCellEditor(DevExpress.XtraSpreadsheet.CellEditorEnterValueMode.Default)
                         Else
-                            Dim strPosition As Int32 = t.SelectionStart
-                            t.Text = t.Text.Insert(strPosition, "<<" & e.Item.Caption & ">>")
+                            Dim intPosition As Int32 = t.SelectionStart
+                            t.Text = t.Text.Insert(intPosition, "<<" & e.Item.Caption & ">>")
                             SpreadsheetControl1.CloseCellEditor(DevExpress.XtraSpreadsheet.CellEditorEnterValueMode.Default)
                         End If
                     End If
