@@ -487,8 +487,7 @@ Partial Public Class DVViewer
             ' Yields one past the largest master key, e.g. keys 3, 7 and 5 give 8. A missing table
             ' or key column, or a failure in the Max or the add, is logged, shown only when
             ' show_error is set, and returns 0.
-            Dim val As Integer = ds.Tables(MasterTableName).AsEnumerable().[Select](Function(s) s(MasterTablePKName)).Max() + 1
-            Return val
+            Return ds.Tables(MasterTableName).AsEnumerable().[Select](Function(s) s(MasterTablePKName)).Max() + 1
         Catch ex As System.Exception
             WriteLog(ex.ToString())
             If ModMain.show_error Then
@@ -504,8 +503,7 @@ Partial Public Class DVViewer
 
             ' One past the largest page key, as in GetMaxDocId; any failure here also logs and
             ' returns 0.
-            Dim val As Integer = ds.Tables(ChildTableName).AsEnumerable().[Select](Function(s) s(ChildTablePKName)).Max() + 1
-            Return val
+            Return ds.Tables(ChildTableName).AsEnumerable().[Select](Function(s) s(ChildTablePKName)).Max() + 1
         Catch ex As System.Exception
             WriteLog(ex.ToString())
             If ModMain.show_error Then
