@@ -165,7 +165,7 @@ Partial Public Class dvEForms
                             drNew("NAME") = frm.caption
                             ' The item bniUserName gets the Username resource, and every other
                             ' dynamic item gets CurrentDate.
-                            drNew("VALUE") = IIf(CStr(itm.Name) = "bniUserName", My.Resources.Username, My.Resources.CurrentDate)
+                            drNew("VALUE") = IIf(itm.Name = "bniUserName", My.Resources.Username, My.Resources.CurrentDate)
                             drNew("TYPE") = CStr(itm.Tag).ToString.Split("♠").First
                             drNew("ITEMS") = DBNull.Value
                             drNew("LINENUMBER") = DBNull.Value
