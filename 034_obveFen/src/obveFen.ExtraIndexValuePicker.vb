@@ -44,11 +44,11 @@ Partial Public Class obveFen
 
                 ' A leading blank row with PID 0 lets the user pick "no value". P1 and P2 get
                 ' empty strings, not DBNull, so display and value are both "".
-                Dim dt5 As DataRow = ds.Tables(lkpExtraAddIndexes.EditValue).NewRow
-                dt5("PID") = 0
-                dt5("P1") = ""
-                dt5("P2") = ""
-                ds.Tables(lkpExtraAddIndexes.EditValue).Rows.InsertAt(dt5, 0)
+                Dim blankRow As DataRow = ds.Tables(lkpExtraAddIndexes.EditValue).NewRow
+                blankRow("PID") = 0
+                blankRow("P1") = ""
+                blankRow("P2") = ""
+                ds.Tables(lkpExtraAddIndexes.EditValue).Rows.InsertAt(blankRow, 0)
 
                 txtExtraAddValue.Properties.DataSource = ds.Tables(lkpExtraAddIndexes.EditValue)
                 ' Lookup columns are added in the order P2, P1, PID. Columns(0) here therefore
@@ -104,8 +104,8 @@ Partial Public Class obveFen
                 ds = objDB.storeProcedureDataset("GETVALUES", paramName_Ar, paramValue_Ar, lkpExtraAddIndexes.EditValue, Nothing, Nothing, Nothing)
 
                 ' Unlike the text branch, this blank row leaves every column DBNull.
-                Dim dt5 As DataRow = ds.Tables(lkpExtraAddIndexes.EditValue).NewRow
-                ds.Tables(lkpExtraAddIndexes.EditValue).Rows.InsertAt(dt5, 0)
+                Dim blankRow As DataRow = ds.Tables(lkpExtraAddIndexes.EditValue).NewRow
+                ds.Tables(lkpExtraAddIndexes.EditValue).Rows.InsertAt(blankRow, 0)
 
 
                 txtExtraAddValue.Properties.DataSource = ds.Tables(lkpExtraAddIndexes.EditValue)
@@ -144,11 +144,11 @@ Partial Public Class obveFen
                 dt.Columns.Add(dc2)
                 dt.Columns.Add(dc3)
                 ds.Tables.Add(dt)
-                Dim dt5 As DataRow = ds.Tables(lkpExtraAddIndexes.EditValue).NewRow
-                dt5("PID") = 0
-                dt5("P1") = ""
-                dt5("P2") = ""
-                ds.Tables(lkpExtraAddIndexes.EditValue).Rows.InsertAt(dt5, 0)
+                Dim blankRow As DataRow = ds.Tables(lkpExtraAddIndexes.EditValue).NewRow
+                blankRow("PID") = 0
+                blankRow("P1") = ""
+                blankRow("P2") = ""
+                ds.Tables(lkpExtraAddIndexes.EditValue).Rows.InsertAt(blankRow, 0)
 
                 txtExtraAddValue.Properties.Columns.Clear()
                 txtExtraAddValue.Properties.DataSource = ds.Tables(lkpExtraAddIndexes.EditValue)
