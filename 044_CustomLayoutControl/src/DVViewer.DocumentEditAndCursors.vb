@@ -358,9 +358,9 @@ Partial Public Class DVViewer
                             bg.Graphics.Clear(Color.White)
 
 
-                            Dim ppp As BaseLayoutItemPainter = CType(LayoutView1, ILayoutControl).PaintStyle.GetPainter(CardInfo)
+                            Dim itemPainter As BaseLayoutItemPainter = CType(LayoutView1, ILayoutControl).PaintStyle.GetPainter(CardInfo)
                             CardInfo.ViewInfo.Cache = New GraphicsCache(New DXPaintEventArgs(bg.Graphics, bounds))
-                            ppp.DrawObject(CardInfo.ViewInfo)
+                            itemPainter.DrawObject(CardInfo.ViewInfo)
                             CardInfo.ViewInfo.Cache = Nothing
                             bg.Render()
                         End Using
