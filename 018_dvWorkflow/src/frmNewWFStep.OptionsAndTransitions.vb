@@ -29,7 +29,7 @@ Partial Public Class frmNewWFStep
             ' A _controlUseAt of 0 logs on the client and UseAt.Server logs on the server. Any
             ' other value swallows the exception without logging. The same pattern repeats in
             ' every handler below.
-            If _controlUseAt = 0 Then
+            If _controlUseAt = UseAt.Client Then
                 ModMain.WriteLogError(ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 ModMain.WriteLogError(ModMain.LogLocation.Server, ex)
@@ -43,7 +43,7 @@ Partial Public Class frmNewWFStep
             spinRemindBefore.Enabled = chkEnableNotification.Checked
             tmBeforedue.Enabled = chkEnableNotification.Checked
         Catch ex As Exception
-            If _controlUseAt = 0 Then
+            If _controlUseAt = UseAt.Client Then
                 ModMain.WriteLogError(ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 ModMain.WriteLogError(ModMain.LogLocation.Server, ex)
@@ -89,7 +89,7 @@ Partial Public Class frmNewWFStep
                 lkpAutoTransElse.EditValue = ""
             End If
         Catch ex As Exception
-            If _controlUseAt = 0 Then
+            If _controlUseAt = UseAt.Client Then
                 ModMain.WriteLogError(ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 ModMain.WriteLogError(ModMain.LogLocation.Server, ex)
@@ -110,7 +110,7 @@ Partial Public Class frmNewWFStep
                 btnDelStepTrans.Enabled = True
             End If
         Catch ex As Exception
-            If _controlUseAt = 0 Then
+            If _controlUseAt = UseAt.Client Then
                 ModMain.WriteLogError(ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 ModMain.WriteLogError(ModMain.LogLocation.Server, ex)
@@ -140,7 +140,7 @@ Partial Public Class frmNewWFStep
             End If
             frmWFStepTrans.Dispose()
         Catch ex As Exception
-            If _controlUseAt = 0 Then
+            If _controlUseAt = UseAt.Client Then
                 ModMain.WriteLogError(ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 ModMain.WriteLogError(ModMain.LogLocation.Server, ex)
@@ -170,7 +170,7 @@ Partial Public Class frmNewWFStep
                 frmWFStepTrans.Dispose()
             End If
         Catch ex As Exception
-            If _controlUseAt = 0 Then
+            If _controlUseAt = UseAt.Client Then
                 ModMain.WriteLogError(ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 ModMain.WriteLogError(ModMain.LogLocation.Server, ex)
@@ -215,7 +215,7 @@ Partial Public Class frmNewWFStep
                 End If
             End If
         Catch ex As Exception
-            If _controlUseAt = 0 Then
+            If _controlUseAt = UseAt.Client Then
                 ModMain.WriteLogError(ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 ModMain.WriteLogError(ModMain.LogLocation.Server, ex)
@@ -253,7 +253,7 @@ Partial Public Class frmNewWFStep
                 gvTransition.FocusedRowHandle = iFocusRowID - 1
             End If
         Catch ex As Exception
-            If _controlUseAt = 0 Then
+            If _controlUseAt = UseAt.Client Then
                 ModMain.WriteLogError(ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 ModMain.WriteLogError(ModMain.LogLocation.Server, ex)
@@ -285,7 +285,7 @@ Partial Public Class frmNewWFStep
                 gvTransition.FocusedRowHandle = iFocusRowID + 1
             End If
         Catch ex As Exception
-            If _controlUseAt = 0 Then
+            If _controlUseAt = UseAt.Client Then
                 ModMain.WriteLogError(ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 ModMain.WriteLogError(ModMain.LogLocation.Server, ex)
@@ -306,7 +306,7 @@ Partial Public Class frmNewWFStep
                 btnEditStepTrans.PerformClick()
             End If
         Catch ex As Exception
-            If _controlUseAt = 0 Then
+            If _controlUseAt = UseAt.Client Then
                 ModMain.WriteLogError(ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 ModMain.WriteLogError(ModMain.LogLocation.Server, ex)
@@ -335,7 +335,7 @@ Partial Public Class frmNewWFStep
                 e.Handled = True
             End If
         Catch ex As Exception
-            If _controlUseAt = 0 Then
+            If _controlUseAt = UseAt.Client Then
                 ModMain.WriteLogError(ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 ModMain.WriteLogError(ModMain.LogLocation.Server, ex)
@@ -370,7 +370,7 @@ Partial Public Class frmNewWFStep
             End If
 
         Catch ex As Exception
-            If _controlUseAt = 0 Then
+            If _controlUseAt = UseAt.Client Then
                 ModMain.WriteLogError(ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 ModMain.WriteLogError(ModMain.LogLocation.Server, ex)
@@ -384,7 +384,7 @@ Partial Public Class frmNewWFStep
             spinODDays.Enabled = chkEnableOVerdue.Checked
             tmAfterdue.Enabled = chkEnableOVerdue.Checked
         Catch ex As Exception
-            If _controlUseAt = 0 Then
+            If _controlUseAt = UseAt.Client Then
                 ModMain.WriteLogError(ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 ModMain.WriteLogError(ModMain.LogLocation.Server, ex)
@@ -398,7 +398,7 @@ Partial Public Class frmNewWFStep
             spinNoOfDays.Enabled = chkSendReminder.Checked
             spinNoOfTimes.Enabled = chkSendReminder.Checked
         Catch ex As Exception
-            If _controlUseAt = 0 Then
+            If _controlUseAt = UseAt.Client Then
                 ModMain.WriteLogError(ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 ModMain.WriteLogError(ModMain.LogLocation.Server, ex)
@@ -420,7 +420,7 @@ Partial Public Class frmNewWFStep
                 chkSendReminder.Enabled = True
             End If
         Catch ex As Exception
-            If _controlUseAt = 0 Then
+            If _controlUseAt = UseAt.Client Then
                 ModMain.WriteLogError(ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 ModMain.WriteLogError(ModMain.LogLocation.Server, ex)
