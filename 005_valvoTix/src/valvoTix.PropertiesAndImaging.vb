@@ -429,12 +429,12 @@ Partial Public Class valvoTix
 
 #Region "All related to GDPicture Viewer"
 
-    Private Function GDPImageFromFileStreamDicom(ByVal strFileName As MemoryStream) As GdPictureStatus
+    Private Function GDPImageFromFileStreamDicom(ByVal msFile As MemoryStream) As GdPictureStatus
         Try
             ' The previous image is released first so its handle is freed before m_main_Img is
             ' overwritten.
             ReleaseGDPImage()
-            m_main_Img = Me.oGdPictureImaging.CreateGdPictureImageFromStream(strFileName)
+            m_main_Img = Me.oGdPictureImaging.CreateGdPictureImageFromStream(msFile)
 
 
             ' A handle of 0 means the image could not be created, and this is reported as Aborted.
@@ -477,7 +477,7 @@ Partial Public Class valvoTix
         End Try
     End Function
 
-    Private Function GDPImageFromFileStream(ByVal strFileName As MemoryStream) As GdPictureStatus
+    Private Function GDPImageFromFileStream(ByVal msFile As MemoryStream) As GdPictureStatus
         Try
             gdPDFViewer.PdfShowDialogForPassword = False
             gdPDFViewer.SilentMode = True
@@ -485,7 +485,7 @@ Partial Public Class valvoTix
 
             ' The status from DisplayFromStream is returned even though regions are cleared and
             ' the viewer refreshed afterwards.
-            Dim oStatus As GdPictureStatus = gdPDFViewer.DisplayFromStream(strFileName)
+            Dim oStatus As GdPictureStatus = gdPDFViewer.DisplayFromStream(msFile)
 
             gdPDFViewer.RemoveAllRegions()
             gdPDFViewer.Refresh()
