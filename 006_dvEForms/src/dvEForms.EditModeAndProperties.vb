@@ -52,7 +52,7 @@ Partial Public Class dvEForms
             If txtFooter.Text = "" Then txtFooter.EditValue = DBNull.Value
             counterValue = ds.Tables(0).Rows(0).Item("COUNTERCURRENTPOSSITION")
             counterStartsFrom = ds.Tables(0).Rows(0).Item("COUNTERSTARTSFROM")
-            strOldDate = ds.Tables(0).Rows(0).Item("CREATEDDATE")
+            dtmOldDate = ds.Tables(0).Rows(0).Item("CREATEDDATE")
 
             ' DBNull.ToString is empty, so a form without a logo keeps the current picture.
             If ds.Tables(0).Rows(0).Item("FORMLOGO").ToString <> "" Then

@@ -148,7 +148,7 @@ Partial Public Class dvEForms
     ''' A DateTime field holds DateTime.MinValue until it is assigned. Comparisons against it
     ''' before then see that value, not Nothing.
     ''' </summary>
-    Private strOldDate As DateTime
+    Private dtmOldDate As DateTime
     Private dynamicFolderpath As String
     ''' <summary>
     ''' This one counter is shared by every method of the control that uses it. A loop over i
