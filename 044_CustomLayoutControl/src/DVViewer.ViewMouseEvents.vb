@@ -227,7 +227,7 @@ Partial Public Class DVViewer
         End Try
     End Sub
 
-    Private Sub laYOUTview1_MouseDown(sender As Object, e As MouseEventArgs) Handles LayoutView1.MouseDown
+    Private Sub LayoutView1_MouseDown(sender As Object, e As MouseEventArgs) Handles LayoutView1.MouseDown
         Try
 
             Dim pt As Point = New Point(e.X, e.Y)
@@ -417,7 +417,7 @@ Partial Public Class DVViewer
         End Try
     End Sub
 
-    Private Sub laYOUTview1_MouseMove(sender As Object, e As MouseEventArgs) Handles LayoutView1.MouseMove
+    Private Sub LayoutView1_MouseMove(sender As Object, e As MouseEventArgs) Handles LayoutView1.MouseMove
         Try
 
             Dim pView1 As LayoutView = CType(sender, LayoutView)
