@@ -424,7 +424,7 @@ Partial Public Class DVViewer
             If childView Is Nothing Then Return
             ' A single page dropped into the gap directly before or after itself in its own
             ' document would not move, so the drag is abandoned.
-            If Not Me.IsMultiSelectedPage AndAlso childView Is Me.downHitView AndAlso (Me.dropTargetPrevCardVisibleIndex = CInt(Me.downHitView.FocusedRowHandle) Or (Me.dropTargetPrevCardVisibleIndex + 1) = CInt(Me.downHitView.FocusedRowHandle)) Then
+            If Not Me.IsMultiSelectedPage AndAlso childView Is Me.downHitView AndAlso (Me.dropTargetPrevCardVisibleIndex = Me.downHitView.FocusedRowHandle Or (Me.dropTargetPrevCardVisibleIndex + 1) = Me.downHitView.FocusedRowHandle) Then
                 ResetObjects()
                 Return
             End If
