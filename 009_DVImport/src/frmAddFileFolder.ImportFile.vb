@@ -49,14 +49,14 @@ Partial Public Class frmAddFileFolder
                         If arlSelItmPaths(i).ToString.ToUpper(Cl_En).EndsWith("PDF") Then
                             PropProf.setFiledetailsprofiledata(arlSelItmPaths(i).ToString, txtfilename.Text.Trim, "", lkupSection.EditValue, txtDesc.Text.Trim, "", IIf((chkOCR.EditValue = 1 Or blnOCRFolder), ProfileProperty.ProfileProperty.OCRProf.ProfileDefault, ProfileProperty.ProfileProperty.OCRProf._OCRNO), txtNotes.Text.Trim, cmbIcon.Value, lkupWF.EditValue, "", False, False, True)
                         Else
-                            PropProf.setFiledetailsprofiledata(arlSelItmPaths(i).ToString, txtfilename.Text.Trim, "", lkupSection.EditValue, txtDesc.Text.Trim, "", CType(9, ProfileProperty.ProfileProperty.OCRProf), txtNotes.Text.Trim, cmbIcon.Value, lkupWF.EditValue, "", False, False, True)
+                            PropProf.setFiledetailsprofiledata(arlSelItmPaths(i).ToString, txtfilename.Text.Trim, "", lkupSection.EditValue, txtDesc.Text.Trim, "", ProfileProperty.ProfileProperty.OCRProf.OtherThanPDF, txtNotes.Text.Trim, cmbIcon.Value, lkupWF.EditValue, "", False, False, True)
                         End If
                         '----->>>>
                     Else
                         If arlSelItmPaths(i).ToString.ToUpper(Cl_En).EndsWith("PDF") Then
                             PropProf.setFiledetailsprofiledata(arlSelItmPaths(i).ToString, "", "", lkupSection.EditValue, txtDesc.Text.Trim, "", IIf((chkOCR.EditValue = 1 Or blnOCRFolder), ProfileProperty.ProfileProperty.OCRProf.ProfileDefault, ProfileProperty.ProfileProperty.OCRProf._OCRNO), txtNotes.Text.Trim, cmbIcon.Value, lkupWF.EditValue, "", False, False, True)
                         Else
-                            PropProf.setFiledetailsprofiledata(arlSelItmPaths(i).ToString, "", "", lkupSection.EditValue, txtDesc.Text.Trim, "", CType(9, ProfileProperty.ProfileProperty.OCRProf), txtNotes.Text.Trim, cmbIcon.Value, lkupWF.EditValue, "", False, False, True)
+                            PropProf.setFiledetailsprofiledata(arlSelItmPaths(i).ToString, "", "", lkupSection.EditValue, txtDesc.Text.Trim, "", ProfileProperty.ProfileProperty.OCRProf.OtherThanPDF, txtNotes.Text.Trim, cmbIcon.Value, lkupWF.EditValue, "", False, False, True)
                         End If
                     End If
                 Next
