@@ -164,14 +164,14 @@ Partial Public Class obveFen
                     dtFolder.Rows(i)("FOLDERID") = arrFoldersIDs.Item(i).Trim()
                     Dim folderNameLength As Integer
                     Dim indexLastSlash As Integer
-                    Dim TName1 As String
+                    Dim strLastFolderID As String
                     folderNameLength = arrFoldersIDs.Item(i).Trim().Length
                     indexLastSlash = arrFoldersIDs.Item(i).LastIndexOf("\")
                     ' Takes the text after the last backslash. For "12\34\56" the length is 8 and
                     ' the last slash is at 5, so Substring(6, 2) gives "56". With no backslash the
                     ' index is -1 and the whole ID is kept.
-                    TName1 = arrFoldersIDs.Item(i).Trim().Substring(indexLastSlash + 1, folderNameLength - indexLastSlash - 1)
-                    dtFolder.Rows(i)("FOLDERNAME") = objDB.cmdExecuteScalar("SELECT DBO.NAMEPATH('" & Replace(TName1, "'", "''") & "','N')", False)
+                    strLastFolderID = arrFoldersIDs.Item(i).Trim().Substring(indexLastSlash + 1, folderNameLength - indexLastSlash - 1)
+                    dtFolder.Rows(i)("FOLDERNAME") = objDB.cmdExecuteScalar("SELECT DBO.NAMEPATH('" & Replace(strLastFolderID, "'", "''") & "','N')", False)
                 Next
 
                 ' Apply-to, send-email, interval, run-at and week-day values are stored as combo
