@@ -202,7 +202,6 @@ Partial Public Class obveFen
 #Region "Defined String"
     Private Function getPropertyIdFromString(ByVal s As String) As String
         Try
-            Dim res As String = ""
             Dim input As String = ""
             If Not String.IsNullOrEmpty(s) Then
                 ' Splitting "Hi <<Name>> there" on "<" gives "Hi ", "" and "Name>> there". The
@@ -246,9 +245,8 @@ Partial Public Class obveFen
             If input = Nothing Then
                 input = ""
             End If
-            res = input
 
-            Return res
+            Return input
         Catch ex As Exception
             ' After logging, the function falls through and returns Nothing rather than an empty
             ' string.
@@ -268,7 +266,6 @@ Partial Public Class obveFen
     Private Function getNameFromPropertyid(ByVal s As String) As String
         Dim str As String = ""
         Try
-            Dim res As String = ""
             Dim input As String = ""
             If Not String.IsNullOrEmpty(s) Then
                 Dim strarray As String() = s.Split("<"c).ToArray
@@ -301,8 +298,7 @@ Partial Public Class obveFen
             If input = Nothing Then
                 input = ""
             End If
-            res = input
-            Return res
+            Return input
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
                 WriteLogError(LogLocation.Client, ex)
