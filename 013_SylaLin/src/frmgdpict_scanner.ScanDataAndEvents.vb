@@ -43,7 +43,7 @@ Partial Public Class frmgdpict_scanner
 		Public blnpasson As Boolean
 	End Class
 
-	Private Sub HyperlinkLabelControl1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles hypClearAll.Click
+	Private Sub hypClearAll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles hypClearAll.Click
 		Try
 			If XtraMessageBox.Show(Message("A277"), strDVTitleClient, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
 				' Thumbnail memory is released before the rows are cleared. FillGallery(0, -1, -1)
