@@ -151,7 +151,7 @@ Partial Public Class frmgdpict_scanner
 		End Try
 	End Sub
 
-	Private Sub tbtblastdoc1_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnlastdoc11.ItemClick
+	Private Sub tbtnlastdoc11_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnlastdoc11.ItemClick
 		Try
 			LastDoc(True)
 		Catch ex As Exception
