@@ -292,7 +292,7 @@ Partial Public Class frmgdpict_scanner
         End Try
     End Sub
 
-    Private Sub MruEdit1_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles mruSrchFldr.ButtonClick
+    Private Sub mruSrchFldr_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles mruSrchFldr.ButtonClick
         Try
             Dim strSrchFl As String
             Dim tpsearch As String
