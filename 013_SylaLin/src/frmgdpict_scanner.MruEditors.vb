@@ -351,7 +351,7 @@ Partial Public Class frmgdpict_scanner
 
     End Sub
 
-    Private Sub MruEdit1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles mruSrchFldr.KeyPress
+    Private Sub mruSrchFldr_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles mruSrchFldr.KeyPress
         Dim strSrchFl As String = ""
 
         Try
