@@ -229,7 +229,7 @@ Partial Public Class frmgdpict_scanner
         End Try
     End Sub
 
-    Private Sub txtSimFlNm_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles mrusim_filename.Validating
+    Private Sub mrusim_filename_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles mrusim_filename.Validating
         Dim drow As DataRow
         Dim arr As New ArrayList
         Try
