@@ -116,7 +116,7 @@ Partial Public Class frmgdpict_scanner
             WriteLogError(ModMain.LogLocation.Client, ex)
         End Try
     End Sub
-    Private Sub profpropbat_gotfocus_profile(ByVal sender As Object) Handles PropProfSim.gotfocus_profile
+    Private Sub PropProfSim_gotfocus_profile(ByVal sender As Object) Handles PropProfSim.gotfocus_profile
         Try
             If Me.blnZoneOCR = True Then focusedcontrol = sender
         Catch ex As Exception
