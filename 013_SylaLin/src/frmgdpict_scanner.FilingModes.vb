@@ -140,12 +140,12 @@ Partial Public Class frmgdpict_scanner
 #Region " Functions  Proc "
 
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-    '  Proc Name   : profpropbat_PropValChanged
+    '  Proc Name   : PropProfSim_PropValChanged
     '  Purpose     : This procedure fires when any rows value is being changed.
     '                accepts key filed values from batch control and copyies into 
     '                appropriate grids.
     '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-    Private Sub profpropbat_PropValChanged(ByVal irow As Integer, ByVal col As DevExpress.XtraGrid.Columns.GridColumn, ByVal value As Object) Handles PropProfSim.PropValChanged
+    Private Sub PropProfSim_PropValChanged(ByVal irow As Integer, ByVal col As DevExpress.XtraGrid.Columns.GridColumn, ByVal value As Object) Handles PropProfSim.PropValChanged
         Try
             Dim strprop, strval As String
             Dim arr As New ArrayList
