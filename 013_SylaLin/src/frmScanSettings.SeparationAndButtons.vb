@@ -468,7 +468,7 @@ Partial Public Class frmScanSettings
         End Try
     End Sub
 
-    Private Sub tbtnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
+    Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
         Try
             btnnew.Enabled = True
             ' Leaves edit mode before the profile is reloaded, so change handlers fired by
