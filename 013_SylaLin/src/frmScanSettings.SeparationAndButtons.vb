@@ -609,7 +609,7 @@ Partial Public Class frmScanSettings
 
     End Sub
 
-    Private Sub tbtnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
+    Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
         Try
             ' When validation fails, or the save throws, blnedit stays True and the form remains
             ' in edit mode.
