@@ -108,7 +108,7 @@ Partial Public Class frmScanJobs
                     rdgScanjobs.SelectedIndex = 1
                     ' Types are split on commas and matched to item descriptions exactly. Spaces
                     ' around a comma, or a difference in case, leave that item unchecked.
-                    Dim arrResult As String() = dr1("FILETYPE").ToString.Split(CType(",", Char))
+                    Dim arrResult As String() = dr1("FILETYPE").ToString.Split(","c)
 
                     For Each itm As CheckedListBoxItem In cklstFileTypes.Items
                         If arrResult.Contains(itm.Description) Then
