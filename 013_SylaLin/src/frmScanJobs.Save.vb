@@ -14,8 +14,7 @@ Partial Public Class frmScanJobs
             drlst = dtscan_barcodemap.Select("SCANSETTINGID='" & scanid & "'")
             If drlst.Count > 0 Then
                 For i As Integer = drlst.Count - 1 To 0 Step -1
-                    Dim drstbar = drlst(i)
-                    dtscan_barcodemap.Rows.Remove(drstbar)
+                    dtscan_barcodemap.Rows.Remove(drlst(i))
                 Next
                 ' AcceptChanges commits every pending change in the table, not just these
                 ' removals, so all rows become Unchanged.
