@@ -262,7 +262,7 @@ Partial Public Class frmgdpict_scanner
     ''' <summary>
     ''' Runs on double-click only.
     ''' </summary>
-    Private Sub TrvTop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles trvtop.DoubleClick
+    Private Sub trvtop_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles trvtop.DoubleClick
         Try
             CloseFolderSearchTree()
         Catch ex As Exception
