@@ -448,7 +448,7 @@ Partial Public Class frmgdpict_scanner
 
     End Sub
 
-    Private Sub GDPIc_scanner_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmgdpict_scanner_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Try
             ' Any key pressed on the form cancels a pending cut in the viewer.
             sylaLin.RollbackCutOperation()
