@@ -143,7 +143,7 @@ Partial Public Class frmgdpict_scanner
 		End Try
 	End Sub
 
-	Private Sub tbtnDocFirst1_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnDocFirst11.ItemClick
+	Private Sub tbtnDocFirst11_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbtnDocFirst11.ItemClick
 		Try
 			FirstDoc(True)
 		Catch ex As Exception
