@@ -168,21 +168,21 @@ Partial Public Class frmgdpict_scanner
                         ' Expects setFiledetailsprofiledata to have added a FILEDETAILS row for
                         ' this DOCID. If it did not, index 0 throws and the page is logged, not
                         ' saved.
-                        Dim strpropid As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
+                        Dim drfiledetails As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
                         Dim strmasteridtemp = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
                         ' The name is upper-cased with Cl_En before the test, so the match ignores
                         ' case. Example: "Invoice.pdf" with ".PDF" becomes "Invoice".
-                        If strpropid(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
-                            strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Remove(strpropid(0).Item("NAME").ToString.Length - getExtension().Length)
+                        If drfiledetails(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
+                            drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Remove(drfiledetails(0).Item("NAME").ToString.Length - getExtension().Length)
                         End If
                         ' "♠" is the field delimiter of the option text, and it is kept out of
                         ' document names.
-                        If strpropid(0).Item("NAME").ToString.Contains("♠") Then
-                            strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Replace("♠", "")
+                        If drfiledetails(0).Item("NAME").ToString.Contains("♠") Then
+                            drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Replace("♠", "")
                         End If
                         ' MASTER DOCNAME is kept equal to the FILEDETAILS NAME before the
                         ' displayed name is refreshed.
-                        strmasteridtemp(0).Item("DOCNAME") = strpropid(0).Item("NAME").ToString
+                        strmasteridtemp(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString
                         sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
                         blnBlankPage = False
                     End If
@@ -222,15 +222,15 @@ Partial Public Class frmgdpict_scanner
                         Else
                             PropProfSim.setFiledetailsprofiledata(iDocucnt.ToString, strDocName, strpath, "", strDesciption, "", ProfileProperty.ProfileProperty.OCRProf.NO, strNotes, -1, "", ".pdf", False, False, True)
                         End If
-                        Dim strpropid As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
+                        Dim drfiledetails As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
                         Dim strmasteridtemp = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
-                        If strpropid(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
-                            strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Remove(strpropid(0).Item("NAME").ToString.Length - getExtension().Length)
+                        If drfiledetails(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
+                            drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Remove(drfiledetails(0).Item("NAME").ToString.Length - getExtension().Length)
                         End If
-                        If strpropid(0).Item("NAME").ToString.Contains("♠") Then
-                            strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Replace("♠", "")
+                        If drfiledetails(0).Item("NAME").ToString.Contains("♠") Then
+                            drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Replace("♠", "")
                         End If
-                        strmasteridtemp(0).Item("DOCNAME") = strpropid(0).Item("NAME").ToString
+                        strmasteridtemp(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString
                         sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
                     End If
                 End If
@@ -399,16 +399,16 @@ Partial Public Class frmgdpict_scanner
 
 
 
-                            Dim strpropid As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
+                            Dim drfiledetails As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
                             Dim strmasteridtemp = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
-                            If strpropid(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
-                                strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Remove(strpropid(0).Item("NAME").ToString.Length - getExtension().Length)
+                            If drfiledetails(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
+                                drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Remove(drfiledetails(0).Item("NAME").ToString.Length - getExtension().Length)
                             End If
-                            If strpropid(0).Item("NAME").ToString.Contains("♠") Then
-                                strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Replace("♠", "")
+                            If drfiledetails(0).Item("NAME").ToString.Contains("♠") Then
+                                drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Replace("♠", "")
 
                             End If
-                            strmasteridtemp(0).Item("DOCNAME") = strpropid(0).Item("NAME").ToString
+                            strmasteridtemp(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString
                             sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
 
                         End If
@@ -457,18 +457,18 @@ Partial Public Class frmgdpict_scanner
                             Else
                                 PropProfSim.setFiledetailsprofiledata(iDocucnt.ToString, strDocName, strpath, "", strDesciption, "", ProfileProperty.ProfileProperty.OCRProf.NO, strNotes, -1, "", strFileExt, False, False, True)
                             End If
-                            Dim strpropid As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
+                            Dim drfiledetails As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
                             Dim strmasteridtemp = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
-                            If strpropid(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
-                                strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Remove(strpropid(0).Item("NAME").ToString.Length - getExtension().Length)
+                            If drfiledetails(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
+                                drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Remove(drfiledetails(0).Item("NAME").ToString.Length - getExtension().Length)
                             End If
 
-                            If strpropid(0).Item("NAME").ToString.Contains("♠") Then
-                                strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Replace("♠", "")
+                            If drfiledetails(0).Item("NAME").ToString.Contains("♠") Then
+                                drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Replace("♠", "")
 
                             End If
 
-                            strmasteridtemp(0).Item("DOCNAME") = strpropid(0).Item("NAME").ToString
+                            strmasteridtemp(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString
                             sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
                         End If
                     End If
@@ -771,16 +771,16 @@ Partial Public Class frmgdpict_scanner
                         Else
                             PropProfSim.setFiledetailsprofiledata(iDocucnt.ToString, strDocName, strpath, "", strDesciption, "", ProfileProperty.ProfileProperty.OCRProf.NO, strNotes, -1, "", strFileExt, False, False, True)
                         End If
-                        Dim strpropid As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
+                        Dim drfiledetails As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
                         Dim strmasteridtemp = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
-                        If strpropid(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
-                            strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Remove(strpropid(0).Item("NAME").ToString.Length - getExtension().Length)
+                        If drfiledetails(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
+                            drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Remove(drfiledetails(0).Item("NAME").ToString.Length - getExtension().Length)
                         End If
-                        If strpropid(0).Item("NAME").ToString.Contains("♠") Then
-                            strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Replace("♠", "")
+                        If drfiledetails(0).Item("NAME").ToString.Contains("♠") Then
+                            drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Replace("♠", "")
 
                         End If
-                        strmasteridtemp(0).Item("DOCNAME") = strpropid(0).Item("NAME").ToString
+                        strmasteridtemp(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString
                         sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
 
                     End If
@@ -938,15 +938,15 @@ Partial Public Class frmgdpict_scanner
                             PropProfSim.setFiledetailsprofiledata(iDocucnt.ToString, strDocName, strpath, "", strDesciption, "", ProfileProperty.ProfileProperty.OCRProf.NO, strNotes, -1, "", ".pdf", False, False, True)
                         End If
 
-                        Dim strpropid As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
+                        Dim drfiledetails As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
                         Dim strmasteridtemp = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
-                        If strpropid(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
-                            strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Remove(strpropid(0).Item("NAME").ToString.Length - getExtension().Length)
+                        If drfiledetails(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
+                            drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Remove(drfiledetails(0).Item("NAME").ToString.Length - getExtension().Length)
                         End If
-                        If strpropid(0).Item("NAME").ToString.Contains("♠") Then
-                            strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Replace("♠", "")
+                        If drfiledetails(0).Item("NAME").ToString.Contains("♠") Then
+                            drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Replace("♠", "")
                         End If
-                        strmasteridtemp(0).Item("DOCNAME") = strpropid(0).Item("NAME").ToString
+                        strmasteridtemp(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString
                         sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
                     Else
                         ' A new document with no value barcodes: properties without pass-on go
@@ -998,16 +998,16 @@ Partial Public Class frmgdpict_scanner
                                 End If
                                 PropProfSim.setFiledetailsprofiledata(iDocucnt.ToString, strDocName, strpath, "", strDesciption, "", ProfileProperty.ProfileProperty.OCRProf.NO, strNotes, -1, "", ".pdf", False, False, True)
                             End If
-                            Dim strpropid As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
+                            Dim drfiledetails As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
                             Dim strmasteridtemp = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
-                            If strpropid(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
-                                strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Remove(strpropid(0).Item("NAME").ToString.Length - getExtension().Length)
+                            If drfiledetails(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
+                                drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Remove(drfiledetails(0).Item("NAME").ToString.Length - getExtension().Length)
                             End If
-                            If strpropid(0).Item("NAME").ToString.Contains("♠") Then
-                                strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Replace("♠", "")
+                            If drfiledetails(0).Item("NAME").ToString.Contains("♠") Then
+                                drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Replace("♠", "")
                             End If
 
-                            strmasteridtemp(0).Item("DOCNAME") = strpropid(0).Item("NAME").ToString
+                            strmasteridtemp(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString
                             sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
                         End If
 
@@ -1082,14 +1082,14 @@ Partial Public Class frmgdpict_scanner
                             PropProfSim.setFiledetailsprofiledata(iDocucnt.ToString, strDocName, strpath, "", strDesciption, "", ProfileProperty.ProfileProperty.OCRProf.NO, strNotes, -1, "", ".pdf", False, False, True)
                         End If
 
-                        Dim strpropid As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
+                        Dim drfiledetails As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
                         Dim strmasteridtemp = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
-                        If strpropid(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
-                            strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Remove(strpropid(0).Item("NAME").ToString.Length - getExtension().Length).Replace("♠", "")
+                        If drfiledetails(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
+                            drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Remove(drfiledetails(0).Item("NAME").ToString.Length - getExtension().Length).Replace("♠", "")
                         End If
-                        strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Replace("♠", "")
+                        drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Replace("♠", "")
 
-                        strmasteridtemp(0).Item("DOCNAME") = strpropid(0).Item("NAME").ToString.Replace("♠", "")
+                        strmasteridtemp(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString.Replace("♠", "")
                         sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
                     End If
 
@@ -1123,15 +1123,15 @@ Partial Public Class frmgdpict_scanner
                             PropProfSim.setFiledetailsprofiledata(iDocucnt.ToString, strDocName, strpath, "", strDesciption, "", ProfileProperty.ProfileProperty.OCRProf.NO, strNotes, -1, "", ".pdf", False, False, True)
                         End If
 
-                        Dim strpropid As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
+                        Dim drfiledetails As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
                         Dim strmasteridtemp = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
-                        If strpropid(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
-                            strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Remove(strpropid(0).Item("NAME").ToString.Length - getExtension().Length).Replace("♠", "")
+                        If drfiledetails(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
+                            drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Remove(drfiledetails(0).Item("NAME").ToString.Length - getExtension().Length).Replace("♠", "")
                         End If
-                        strpropid(0).Item("NAME") = strpropid(0).Item("NAME").ToString.Replace("♠", "")
+                        drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Replace("♠", "")
 
 
-                        strmasteridtemp(0).Item("DOCNAME") = strpropid(0).Item("NAME").ToString.Replace("♠", "")
+                        strmasteridtemp(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString.Replace("♠", "")
                         sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
 
                     End If
