@@ -169,7 +169,7 @@ Partial Public Class frmgdpict_scanner
                         ' this DOCID. If it did not, index 0 throws and the page is logged, not
                         ' saved.
                         Dim drfiledetails As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
-                        Dim strmasteridtemp = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
+                        Dim drmaster = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
                         ' The name is upper-cased with Cl_En before the test, so the match ignores
                         ' case. Example: "Invoice.pdf" with ".PDF" becomes "Invoice".
                         If drfiledetails(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
@@ -182,8 +182,8 @@ Partial Public Class frmgdpict_scanner
                         End If
                         ' MASTER DOCNAME is kept equal to the FILEDETAILS NAME before the
                         ' displayed name is refreshed.
-                        strmasteridtemp(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString
-                        sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
+                        drmaster(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString
+                        sylaLin.UpdateDocumentName(drmaster(0).Item("DOCID"), drmaster(0).Item("DOCNAME"))
                         blnBlankPage = False
                     End If
                 End If
@@ -223,15 +223,15 @@ Partial Public Class frmgdpict_scanner
                             PropProfSim.setFiledetailsprofiledata(iDocucnt.ToString, strDocName, strpath, "", strDesciption, "", ProfileProperty.ProfileProperty.OCRProf.NO, strNotes, -1, "", ".pdf", False, False, True)
                         End If
                         Dim drfiledetails As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
-                        Dim strmasteridtemp = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
+                        Dim drmaster = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
                         If drfiledetails(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
                             drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Remove(drfiledetails(0).Item("NAME").ToString.Length - getExtension().Length)
                         End If
                         If drfiledetails(0).Item("NAME").ToString.Contains("♠") Then
                             drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Replace("♠", "")
                         End If
-                        strmasteridtemp(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString
-                        sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
+                        drmaster(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString
+                        sylaLin.UpdateDocumentName(drmaster(0).Item("DOCID"), drmaster(0).Item("DOCNAME"))
                     End If
                 End If
             ElseIf blnBrCode = True Then
@@ -400,7 +400,7 @@ Partial Public Class frmgdpict_scanner
 
 
                             Dim drfiledetails As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
-                            Dim strmasteridtemp = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
+                            Dim drmaster = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
                             If drfiledetails(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
                                 drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Remove(drfiledetails(0).Item("NAME").ToString.Length - getExtension().Length)
                             End If
@@ -408,8 +408,8 @@ Partial Public Class frmgdpict_scanner
                                 drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Replace("♠", "")
 
                             End If
-                            strmasteridtemp(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString
-                            sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
+                            drmaster(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString
+                            sylaLin.UpdateDocumentName(drmaster(0).Item("DOCID"), drmaster(0).Item("DOCNAME"))
 
                         End If
                         oGdPictureImaging.Barcode1DReaderClear()
@@ -458,7 +458,7 @@ Partial Public Class frmgdpict_scanner
                                 PropProfSim.setFiledetailsprofiledata(iDocucnt.ToString, strDocName, strpath, "", strDesciption, "", ProfileProperty.ProfileProperty.OCRProf.NO, strNotes, -1, "", strFileExt, False, False, True)
                             End If
                             Dim drfiledetails As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
-                            Dim strmasteridtemp = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
+                            Dim drmaster = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
                             If drfiledetails(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
                                 drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Remove(drfiledetails(0).Item("NAME").ToString.Length - getExtension().Length)
                             End If
@@ -468,8 +468,8 @@ Partial Public Class frmgdpict_scanner
 
                             End If
 
-                            strmasteridtemp(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString
-                            sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
+                            drmaster(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString
+                            sylaLin.UpdateDocumentName(drmaster(0).Item("DOCID"), drmaster(0).Item("DOCNAME"))
                         End If
                     End If
                 End If
@@ -772,7 +772,7 @@ Partial Public Class frmgdpict_scanner
                             PropProfSim.setFiledetailsprofiledata(iDocucnt.ToString, strDocName, strpath, "", strDesciption, "", ProfileProperty.ProfileProperty.OCRProf.NO, strNotes, -1, "", strFileExt, False, False, True)
                         End If
                         Dim drfiledetails As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
-                        Dim strmasteridtemp = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
+                        Dim drmaster = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
                         If drfiledetails(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
                             drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Remove(drfiledetails(0).Item("NAME").ToString.Length - getExtension().Length)
                         End If
@@ -780,8 +780,8 @@ Partial Public Class frmgdpict_scanner
                             drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Replace("♠", "")
 
                         End If
-                        strmasteridtemp(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString
-                        sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
+                        drmaster(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString
+                        sylaLin.UpdateDocumentName(drmaster(0).Item("DOCID"), drmaster(0).Item("DOCNAME"))
 
                     End If
 
@@ -939,15 +939,15 @@ Partial Public Class frmgdpict_scanner
                         End If
 
                         Dim drfiledetails As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
-                        Dim strmasteridtemp = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
+                        Dim drmaster = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
                         If drfiledetails(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
                             drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Remove(drfiledetails(0).Item("NAME").ToString.Length - getExtension().Length)
                         End If
                         If drfiledetails(0).Item("NAME").ToString.Contains("♠") Then
                             drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Replace("♠", "")
                         End If
-                        strmasteridtemp(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString
-                        sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
+                        drmaster(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString
+                        sylaLin.UpdateDocumentName(drmaster(0).Item("DOCID"), drmaster(0).Item("DOCNAME"))
                     Else
                         ' A new document with no value barcodes: properties without pass-on go
                         ' back to their defaults, and pass-on properties carry over from the
@@ -999,7 +999,7 @@ Partial Public Class frmgdpict_scanner
                                 PropProfSim.setFiledetailsprofiledata(iDocucnt.ToString, strDocName, strpath, "", strDesciption, "", ProfileProperty.ProfileProperty.OCRProf.NO, strNotes, -1, "", ".pdf", False, False, True)
                             End If
                             Dim drfiledetails As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
-                            Dim strmasteridtemp = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
+                            Dim drmaster = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
                             If drfiledetails(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
                                 drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Remove(drfiledetails(0).Item("NAME").ToString.Length - getExtension().Length)
                             End If
@@ -1007,8 +1007,8 @@ Partial Public Class frmgdpict_scanner
                                 drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Replace("♠", "")
                             End If
 
-                            strmasteridtemp(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString
-                            sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
+                            drmaster(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString
+                            sylaLin.UpdateDocumentName(drmaster(0).Item("DOCID"), drmaster(0).Item("DOCNAME"))
                         End If
 
                     End If
@@ -1083,14 +1083,14 @@ Partial Public Class frmgdpict_scanner
                         End If
 
                         Dim drfiledetails As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
-                        Dim strmasteridtemp = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
+                        Dim drmaster = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
                         If drfiledetails(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
                             drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Remove(drfiledetails(0).Item("NAME").ToString.Length - getExtension().Length).Replace("♠", "")
                         End If
                         drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Replace("♠", "")
 
-                        strmasteridtemp(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString.Replace("♠", "")
-                        sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
+                        drmaster(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString.Replace("♠", "")
+                        sylaLin.UpdateDocumentName(drmaster(0).Item("DOCID"), drmaster(0).Item("DOCNAME"))
                     End If
 
 
@@ -1124,15 +1124,15 @@ Partial Public Class frmgdpict_scanner
                         End If
 
                         Dim drfiledetails As DataRow() = PropProfSim.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='" & iDocucnt & "'")
-                        Dim strmasteridtemp = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
+                        Dim drmaster = dsscan.Tables("MASTER").Select("DOCID='" & iDocucnt & "'")
                         If drfiledetails(0).Item("NAME").ToString.ToUpper(Cl_En).EndsWith(getExtension()) = True Then
                             drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Remove(drfiledetails(0).Item("NAME").ToString.Length - getExtension().Length).Replace("♠", "")
                         End If
                         drfiledetails(0).Item("NAME") = drfiledetails(0).Item("NAME").ToString.Replace("♠", "")
 
 
-                        strmasteridtemp(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString.Replace("♠", "")
-                        sylaLin.UpdateDocumentName(strmasteridtemp(0).Item("DOCID"), strmasteridtemp(0).Item("DOCNAME"))
+                        drmaster(0).Item("DOCNAME") = drfiledetails(0).Item("NAME").ToString.Replace("♠", "")
+                        sylaLin.UpdateDocumentName(drmaster(0).Item("DOCID"), drmaster(0).Item("DOCNAME"))
 
                     End If
 
