@@ -431,8 +431,8 @@ Partial Public Class frmgdpict_scanner
                 strrefsuffix = "Etmpscan0"
                 System.IO.Directory.CreateDirectory(strScanFolderName & iCurrtentPageID)
             Else
-                Dim strpos As Integer = System.IO.Path.GetFileName(strCurrentfilename).IndexOf(".")
-                Dim newstr As Integer = CInt(System.IO.Path.GetFileName(strCurrentfilename).Substring(8, strpos - 8)) + 1
+                Dim pos As Integer = System.IO.Path.GetFileName(strCurrentfilename).IndexOf(".")
+                Dim newstr As Integer = CInt(System.IO.Path.GetFileName(strCurrentfilename).Substring(8, pos - 8)) + 1
                 strrefsuffix = String.Format("Etmpscan{0}", newstr)
             End If
 
