@@ -334,8 +334,8 @@ Partial Public Class frmgdpict_scanner
                             ' Etmpscan4. A name of another shape fails here and the error is
                             ' logged.
                             Dim pos As Integer = System.IO.Path.GetFileName(strFileName).IndexOf(".")
-                            Dim newstr As Integer = CInt(System.IO.Path.GetFileName(strFileName).Substring(8, pos - 8)) + 1
-                            strrefsuffix = String.Format("Etmpscan{0}", newstr)
+                            Dim intnext As Integer = CInt(System.IO.Path.GetFileName(strFileName).Substring(8, pos - 8)) + 1
+                            strrefsuffix = String.Format("Etmpscan{0}", intnext)
                         End If
 
                         ' The save format follows the old file's extension, so the new copy keeps
@@ -432,8 +432,8 @@ Partial Public Class frmgdpict_scanner
                 System.IO.Directory.CreateDirectory(strScanFolderName & iCurrtentPageID)
             Else
                 Dim pos As Integer = System.IO.Path.GetFileName(strCurrentfilename).IndexOf(".")
-                Dim newstr As Integer = CInt(System.IO.Path.GetFileName(strCurrentfilename).Substring(8, pos - 8)) + 1
-                strrefsuffix = String.Format("Etmpscan{0}", newstr)
+                Dim intnext As Integer = CInt(System.IO.Path.GetFileName(strCurrentfilename).Substring(8, pos - 8)) + 1
+                strrefsuffix = String.Format("Etmpscan{0}", intnext)
             End If
 
 
@@ -553,8 +553,8 @@ Partial Public Class frmgdpict_scanner
 
                         Else
                             Dim pos As Integer = System.IO.Path.GetFileName(strFileName).IndexOf(".")
-                            Dim newstr As Integer = CInt(System.IO.Path.GetFileName(strFileName).Substring(8, pos - 8)) + 1
-                            strrefsuffix = String.Format("Etmpscan{0}", newstr)
+                            Dim intnext As Integer = CInt(System.IO.Path.GetFileName(strFileName).Substring(8, pos - 8)) + 1
+                            strrefsuffix = String.Format("Etmpscan{0}", intnext)
                         End If
 
                         If strFileName.ToLower(Cl_En).EndsWith("tif") = True Then
