@@ -39,7 +39,7 @@ Partial Public Class frmgdpict_scanner
         Dim lstBarcodeValues As New List(Of frmgdpict_scanner.BarcodeObj)
         Dim lstBarcodeValues_afterSep As New List(Of frmgdpict_scanner.BarcodeObj)
         Dim lstBarcodeValues_Val As New List(Of frmgdpict_scanner.BarcodeValues)
-        Dim dtMaster As DataRow
+        Dim drnewmaster As DataRow
         Dim strFileExt As String = ".pdf"
         Try
             blnExceptionOccur = False
@@ -146,12 +146,12 @@ Partial Public Class frmgdpict_scanner
                         ' carry this DOCID, so they belong to the new document.
                         ipgs_in_file = 0
                         iDocucnt = iDocucnt + 1
-                        dtMaster = dsscan.Tables("MASTER").NewRow()
-                        dtMaster("DOCID") = iDocucnt
-                        dtMaster("DOCNAME") = strDocName
-                        dtMaster("ORDERID") = iDocucnt
-                        dsscan.Tables("MASTER").Rows.Add(dtMaster)
-                        Batgroup = sylaLin.CreateBlankDocument(dtMaster("DOCID"), dtMaster("DOCNAME"), dtMaster("ORDERID"))
+                        drnewmaster = dsscan.Tables("MASTER").NewRow()
+                        drnewmaster("DOCID") = iDocucnt
+                        drnewmaster("DOCNAME") = strDocName
+                        drnewmaster("ORDERID") = iDocucnt
+                        dsscan.Tables("MASTER").Rows.Add(drnewmaster)
+                        Batgroup = sylaLin.CreateBlankDocument(drnewmaster("DOCID"), drnewmaster("DOCNAME"), drnewmaster("ORDERID"))
                         Dim strpath As String
                         ' A focused node whose PATH is "DV" stores to strfolderid. Any other
                         ' node's PATH is used directly.
@@ -195,7 +195,7 @@ Partial Public Class frmgdpict_scanner
                     If ipgs_in_file = 0 Then
                     Else
                         ipgs_in_file = 0
-                        dtMaster = dsscan.Tables("MASTER").NewRow()
+                        drnewmaster = dsscan.Tables("MASTER").NewRow()
                         If blncustomname = False Then
                             If blnmrufilename = False Then
                                 strDocName = setdefaultFileName()
@@ -206,11 +206,11 @@ Partial Public Class frmgdpict_scanner
                             strDocName = setFileName()
                         End If
                         iDocucnt = iDocucnt + 1
-                        dtMaster("DOCID") = iDocucnt
-                        dtMaster("DOCNAME") = strDocName
-                        dtMaster("ORDERID") = iDocucnt
-                        dsscan.Tables("MASTER").Rows.Add(dtMaster)
-                        Batgroup = sylaLin.CreateBlankDocument(dtMaster("DOCID"), dtMaster("DOCNAME"), dtMaster("ORDERID"))
+                        drnewmaster("DOCID") = iDocucnt
+                        drnewmaster("DOCNAME") = strDocName
+                        drnewmaster("ORDERID") = iDocucnt
+                        dsscan.Tables("MASTER").Rows.Add(drnewmaster)
+                        Batgroup = sylaLin.CreateBlankDocument(drnewmaster("DOCID"), drnewmaster("DOCNAME"), drnewmaster("ORDERID"))
                         Dim strpath As String
                         If trvLocation.FocusedNode("PATH") = "DV" Then
                             strpath = strfolderid
@@ -369,12 +369,12 @@ Partial Public Class frmgdpict_scanner
                             End If
 
                             iDocucnt = iDocucnt + 1
-                            dtMaster = dsscan.Tables("MASTER").NewRow()
-                            dtMaster("DOCID") = iDocucnt
-                            dtMaster("DOCNAME") = strDocName
-                            dtMaster("ORDERID") = iDocucnt
-                            dsscan.Tables("MASTER").Rows.Add(dtMaster)
-                            Batgroup = sylaLin.CreateBlankDocument(dtMaster("DOCID"), dtMaster("DOCNAME"), dtMaster("ORDERID"))
+                            drnewmaster = dsscan.Tables("MASTER").NewRow()
+                            drnewmaster("DOCID") = iDocucnt
+                            drnewmaster("DOCNAME") = strDocName
+                            drnewmaster("ORDERID") = iDocucnt
+                            dsscan.Tables("MASTER").Rows.Add(drnewmaster)
+                            Batgroup = sylaLin.CreateBlankDocument(drnewmaster("DOCID"), drnewmaster("DOCNAME"), drnewmaster("ORDERID"))
                             ' The new document group is already created, so a skipped separator
                             ' page leaves it to begin with the next saved page.
                             If blnSkipBarcodeSeparator Then
@@ -427,7 +427,7 @@ Partial Public Class frmgdpict_scanner
                     If arrAdrTmplt.Contains(arr) Then
                         Dim Confidence As Short = oGdPictureImaging.ADRGetLastConfidenceFromTemplate(arr)
                         If Confidence >= ADRPercent Then
-                            dtMaster = dsscan.Tables("MASTER").NewRow()
+                            drnewmaster = dsscan.Tables("MASTER").NewRow()
                             ipgs_in_file = 0
                             If blncustomname = False Then
                                 If blnmrufilename = False Then
@@ -441,11 +441,11 @@ Partial Public Class frmgdpict_scanner
 
                             iDocucnt = iDocucnt + 1
 
-                            dtMaster("DOCID") = iDocucnt
-                            dtMaster("DOCNAME") = strDocName
-                            dtMaster("ORDERID") = iDocucnt
-                            dsscan.Tables("MASTER").Rows.Add(dtMaster)
-                            Batgroup = sylaLin.CreateBlankDocument(dtMaster("DOCID"), dtMaster("DOCNAME"), dtMaster("ORDERID"))
+                            drnewmaster("DOCID") = iDocucnt
+                            drnewmaster("DOCNAME") = strDocName
+                            drnewmaster("ORDERID") = iDocucnt
+                            dsscan.Tables("MASTER").Rows.Add(drnewmaster)
+                            Batgroup = sylaLin.CreateBlankDocument(drnewmaster("DOCID"), drnewmaster("DOCNAME"), drnewmaster("ORDERID"))
                             Dim strpath As String
                             If trvLocation.FocusedNode("PATH") = "DV" Then
                                 strpath = strfolderid
@@ -747,12 +747,12 @@ Partial Public Class frmgdpict_scanner
                         End If
 
                         iDocucnt = iDocucnt + 1
-                        dtMaster = dsscan.Tables("MASTER").NewRow()
-                        dtMaster("DOCID") = iDocucnt
-                        dtMaster("DOCNAME") = strDocName
-                        dtMaster("ORDERID") = iDocucnt
-                        dsscan.Tables("MASTER").Rows.Add(dtMaster)
-                        Batgroup = sylaLin.CreateBlankDocument(dtMaster("DOCID"), dtMaster("DOCNAME"), dtMaster("ORDERID"))
+                        drnewmaster = dsscan.Tables("MASTER").NewRow()
+                        drnewmaster("DOCID") = iDocucnt
+                        drnewmaster("DOCNAME") = strDocName
+                        drnewmaster("ORDERID") = iDocucnt
+                        dsscan.Tables("MASTER").Rows.Add(drnewmaster)
+                        Batgroup = sylaLin.CreateBlankDocument(drnewmaster("DOCID"), drnewmaster("DOCNAME"), drnewmaster("ORDERID"))
                         If blnSkipBarcodeSeparator Then
                             blnSkipImage = True
                         Else
@@ -1181,15 +1181,15 @@ Partial Public Class frmgdpict_scanner
                 ElseIf getExtension() = ".PNG" Then
                     oGdPictureImaging.SaveAsPNG(m_imageid, strScanFolderName + str)
                 End If
-                ' dtMaster is reused for the CHILD row. DOCID ties the page to the latest
+                ' drnewmaster is reused for the CHILD row. DOCID ties the page to the latest
                 ' document, and ORDERID is its batch-wide page number.
-                dtMaster = dsscan.Tables("CHILD").NewRow()
-                dtMaster("PAGEID") = sylaLin.GetMaxPageId()
-                dtMaster("DOCID") = iDocucnt
-                dtMaster("ORDERID") = ipagecnt
-                dtMaster("FILENAME") = strScanFolderName + str
-                dsscan.Tables("CHILD").Rows.Add(dtMaster)
-                sylaLin.AddPage(Batgroup, dtMaster("PAGEID"), dtMaster("DOCID"), dtMaster("ORDERID"), dtMaster("FILENAME"))
+                drnewmaster = dsscan.Tables("CHILD").NewRow()
+                drnewmaster("PAGEID") = sylaLin.GetMaxPageId()
+                drnewmaster("DOCID") = iDocucnt
+                drnewmaster("ORDERID") = ipagecnt
+                drnewmaster("FILENAME") = strScanFolderName + str
+                dsscan.Tables("CHILD").Rows.Add(drnewmaster)
+                sylaLin.AddPage(Batgroup, drnewmaster("PAGEID"), drnewmaster("DOCID"), drnewmaster("ORDERID"), drnewmaster("FILENAME"))
                 sylaLin.SetTopRowIndex(-1)
                 DVImport.MainModule.OptimizeMemory()
             ElseIf chkSkpBlnkPg.Checked = True AndAlso oGdPictureImaging.IsBlank(m_imageid, spnBlnkPg.Value) Then
