@@ -133,50 +133,50 @@ Partial Public Class frmScanSettings
     ''' </summary>
     Private Function setBarcode(ByVal strbrcdarr() As String, ByVal strbrcd As String) As Boolean
         Try
-            Dim int As String
-            ' int is a String, so each number is stored as its decimal text. For example, "Code
+            Dim strBarcode As String
+            ' strBarcode is a String, so each number is stored as its decimal text. For example, "Code
             ' 128" becomes "4096". Any unknown name becomes "0".
             If strbrcd = "Code 39" Then
-                int = 32
+                strBarcode = 32
             ElseIf strbrcd = "Code 93" Then
-                int = 16384
+                strBarcode = 16384
             ElseIf strbrcd = "Industrial 2 of 5" Then
-                int = 1
+                strBarcode = 1
             ElseIf strbrcd = "Inverted 2 of 5" Then
-                int = 2
+                strBarcode = 2
             ElseIf strbrcd = "Interleaved 2 of 5" Then
-                int = 4
+                strBarcode = 4
             ElseIf strbrcd = "Iata 2 of 5" Then
-                int = 8
+                strBarcode = 8
             ElseIf strbrcd = "Matrix 2 of 5" Then
-                int = 16
+                strBarcode = 16
             ElseIf strbrcd = "Codabar" Then
-                int = 64
+                strBarcode = 64
             ElseIf strbrcd = "Bcd Matrix" Then
-                int = 128
+                strBarcode = 128
             ElseIf strbrcd = "DataLogic 2 of 5" Then
-                int = 256
+                strBarcode = 256
             ElseIf strbrcd = "Code 128" Then
-                int = 4096
+                strBarcode = 4096
             ElseIf strbrcd = "EAN 8" Then
-                int = 131072
+                strBarcode = 131072
             ElseIf strbrcd = "EAN 13" Then
-                int = 32768
+                strBarcode = 32768
             ElseIf strbrcd = "UPC Version A" Then
-                int = 65536
+                strBarcode = 65536
             ElseIf strbrcd = "UPC Version B" Then
-                int = 262144
+                strBarcode = 262144
             ElseIf strbrcd = "ADD 2" Then
-                int = 1048576
+                strBarcode = 1048576
             ElseIf strbrcd = "ADD 5" Then
-                int = 524288
+                strBarcode = 524288
             Else
-                int = 0
+                strBarcode = 0
             End If
 
             ' Matching is exact text. The list is split on "," without trimming, so an entry "
             ' 4096" with a space does not match "4096".
-            If strbrcdarr.Contains(int) Then
+            If strbrcdarr.Contains(strBarcode) Then
                 Return True
             Else
                 Return False
