@@ -338,7 +338,7 @@ Partial Public Class frmScanJobs
             Else
                 Dim strfiletypes As String = ""
                 Dim bvar As CheckedListBoxItem
-                For Each bvar In CType(cklstFileTypes, CheckedListBoxControl).Items
+                For Each bvar In cklstFileTypes.Items
                     If bvar.CheckState = System.Windows.Forms.CheckState.Checked Then
                         ' Each checked type is followed by a comma, so the stored list keeps a
                         ' trailing comma. Example: "PDF,TIF,". With nothing checked it is an empty
