@@ -354,7 +354,7 @@ Partial Public Class frmgdpict_scanner
                         Next
 
                         If strfilling_manual = "True" Then
-                            PropProfSim.setFiledetailsprofiledata(dr("DOCID"), CStr(IIf(filename = "", "♠", filename)), strfoldid, (CType(lkpSimSection.EditValue, Object).ToString), RemoveUnreadablechrs(txtSimDesc.Text.Trim), "", ProfileProperty.ProfileProperty.OCRProf.EnableOCR, strNotes, -1, "", getExtension, True, False, True)
+                            PropProfSim.setFiledetailsprofiledata(dr("DOCID"), CStr(IIf(filename = "", "♠", filename)), strfoldid, lkpSimSection.EditValue.ToString, RemoveUnreadablechrs(txtSimDesc.Text.Trim), "", ProfileProperty.ProfileProperty.OCRProf.EnableOCR, strNotes, -1, "", getExtension, True, False, True)
                         Else
 
                             ' The document keeps its own name when there is no FLNAME mapping or
@@ -413,7 +413,7 @@ Partial Public Class frmgdpict_scanner
 
 
                         If strfilling_manual = "True" Then
-                            PropProfSim.setFiledetailsprofiledata(rw.DocId, CStr(IIf(filename = "", "♠", filename)), strfoldid, (CType(lkpSimSection.EditValue, Object).ToString), RemoveUnreadablechrs(txtSimDesc.Text.Trim), "", ProfileProperty.ProfileProperty.OCRProf.EnableOCR, strNotes, -1, "", getExtension, True, False, True)
+                            PropProfSim.setFiledetailsprofiledata(rw.DocId, CStr(IIf(filename = "", "♠", filename)), strfoldid, lkpSimSection.EditValue.ToString, RemoveUnreadablechrs(txtSimDesc.Text.Trim), "", ProfileProperty.ProfileProperty.OCRProf.EnableOCR, strNotes, -1, "", getExtension, True, False, True)
                         Else
                             PropProfSim.setFiledetailsprofiledata(rw.DocId, "", strfoldid, "", strDesciption, "", ProfileProperty.ProfileProperty.OCRProf.EnableOCR, strNotes, -1, "", getExtension, False, False, True)
                         End If
