@@ -4,7 +4,7 @@ Imports DVImport
 
 ' Issue 94, item 5: the import dialog's Description typed right after an index value's edit.
 <Collection("db")>
-Public Class Issue94DescriptionTests
+Public Class DescriptionAfterIndexEditTests
     Private Shared Sub Wait(ByVal ticks As Integer)
         For i As Integer = 1 To ticks
             Application.DoEvents()

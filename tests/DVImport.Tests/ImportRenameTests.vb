@@ -4,7 +4,7 @@ Imports DVImport
 
 ' Issue 79: files renamed in the import dialog's list before their destination and profile are picked.
 <Collection("db")>
-Public Class Issue79ImportRenameTests
+Public Class ImportRenameTests
     ' draft79.txt and memo79.txt, each renamed (Rename, the name typed and Enter), then the destination Invoices, for the
     ' second file the profile Email, and Import: both are filed under their new names.
     <Fact>

@@ -4,7 +4,7 @@ Imports DVImport
 
 ' Issue 97, item 3: the import dialog's Description clicked while an index cell's list of values is open.
 <Collection("db")>
-Public Class Issue97DescriptionListTests
+Public Class DescriptionWithOpenListTests
     Private Shared Sub Wait(ByVal ticks As Integer)
         For i As Integer = 1 To ticks
             Application.DoEvents()

@@ -2,7 +2,7 @@ Imports DVImport
 
 ' Issue 103: Cancel in the import dialog before a destination is picked.
 <Collection("db")>
-Public Class Issue103CancelTests
+Public Class ImportCancelTests
     ' Two files sent (SENDTODVSB), no destination picked, Cancel: the dialog closes with no message box (errors shown,
     ' as the program shows them).
     <Fact>

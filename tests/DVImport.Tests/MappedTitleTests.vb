@@ -3,7 +3,7 @@ Imports DVImport
 
 ' Issue 79: the destination's profile maps the description and notes from its index values (no file-name mapping).
 <Collection("db")>
-Public Class Issue79MappedTitleTests
+Public Class MappedTitleTests
     ' mapped79.txt renamed to kept79, then the destination Invoices (profile General, Reference REF-1) and Import: the
     ' file is filed under its new name with the description and notes the mappings make.
     <Fact>

@@ -4,7 +4,7 @@ Imports DVImport
 
 ' Issue 103, item 2: Escape in an index cell of the import dialog being edited.
 <Collection("db")>
-Public Class Issue103CellEscapeTests
+Public Class IndexCellEscapeTests
     ' A file, destination Invoices (profile General, its text index Reference, REF-1 by default): a click into Reference's
     ' cell, "Budget" typed, Escape: the dialog stays open, and Import files the file with REF-1.
     <Fact>
