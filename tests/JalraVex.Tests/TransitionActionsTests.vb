@@ -3,7 +3,7 @@ Imports JalraVex.MelranexWorkflow
 
 ' Issue 86: taking a transition carries out its document actions on each document of the instance.
 <Collection("db")>
-Public Class Issue86TransitionActionsTests
+Public Class TransitionActionsTests
     Public Sub New(fx As SqlServerFixture)
     End Sub
 

@@ -3,7 +3,7 @@ Imports JalraVex.MelranexWorkflow
 
 ' Issue 93 item 2: a transition that completes its workflow starts the next workflow (STARTNEXTWF) on the instance's documents.
 <Collection("db")>
-Public Class Issue93NextWorkflowTests
+Public Class NextWorkflowTests
     Public Sub New(fx As SqlServerFixture)
     End Sub
 
