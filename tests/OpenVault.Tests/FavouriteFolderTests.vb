@@ -3,7 +3,7 @@ Imports OpenVault
 
 ' Issue 75: function ABSOLUTESECURTYOWNERID, through the repository dialog's Favorites.
 <Collection("db")>
-Public Class Issue75FavouriteFolderTests
+Public Class FavouriteFolderTests
     Public Sub New(fx As SqlServerFixture)
     End Sub
 
