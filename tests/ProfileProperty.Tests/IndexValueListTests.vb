@@ -2,7 +2,7 @@ Imports PP = ProfileProperty.ProfileProperty
 
 ' Issue 140: the index grid's list of an external index, and the dialog that adds a value to a static list.
 <Collection("db")>
-Public Class Issue140Tests
+Public Class IndexValueListTests
     Public Sub New(fx As SqlServerFixture)
         SqlServerFixture.Scalar("IF NOT EXISTS (SELECT 1 FROM PROFILE WHERE PROFILEID = 'PF0140') BEGIN " &
             "INSERT INTO PROFILE (PROFILEID, PROFILENAME, PROFILEDESC, ISLIVE) VALUES ('PF0140', 'Shipment', '', 0) " &

@@ -2,7 +2,7 @@ Imports PP = ProfileProperty.ProfileProperty
 
 ' Issue 140: a live profile (Address: Country, then Capital filled in from Country through its lookup query).
 <Collection("db")>
-Public Class Issue140DependentIndexTests
+Public Class DependentIndexTests
     Public Sub New(fx As SqlServerFixture)
         SqlServerFixture.Scalar("IF NOT EXISTS (SELECT 1 FROM PROFILE WHERE PROFILEID = 'PF0142') BEGIN " &
             "INSERT INTO PROFILE (PROFILEID, PROFILENAME, PROFILEDESC, ISLIVE) VALUES ('PF0142', 'Address', '', 1) " &

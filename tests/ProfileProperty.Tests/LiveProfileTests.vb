@@ -3,7 +3,7 @@ Imports PP = ProfileProperty.ProfileProperty
 ' Issue 140: the index ids and values the import (009) and the scanning station (013) file a document with, on a
 ' live profile whose index Client is filled from the index Client no.
 <Collection("db")>
-Public Class Issue140LiveProfileTests
+Public Class LiveProfileTests
     Public Sub New(fx As SqlServerFixture)
         SqlServerFixture.Scalar("IF NOT EXISTS (SELECT 1 FROM PROFILE WHERE PROFILEID = 'PF0144') BEGIN " &
             "INSERT INTO PROFILE (PROFILEID, PROFILENAME, PROFILEDESC, ISLIVE) VALUES ('PF0144', 'Case', '', 1) " &

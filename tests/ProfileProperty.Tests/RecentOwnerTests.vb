@@ -3,7 +3,7 @@ Imports PP = ProfileProperty.ProfileProperty
 ' Issue 75: function WF_GETUSERNAMELIST, through the recent index values the import keeps (SaveToRecentList) and the
 ' list the panel's star button shows.
 <Collection("db")>
-Public Class Issue75RecentOwnerTests
+Public Class RecentOwnerTests
     Public Sub New(fx As SqlServerFixture)
         SqlServerFixture.Scalar("IF NOT EXISTS (SELECT 1 FROM PROFILE WHERE PROFILEID = 'PF0075') BEGIN " &
             "INSERT INTO PROFILE (PROFILEID, PROFILENAME, PROFILEDESC, ISLIVE) VALUES ('PF0075', 'Contract', '', 0) " &
