@@ -4,7 +4,7 @@ Imports Server_Application
 ' Issue 74: the grids of the profile dialog and of the Workflow tab as the Server Manager opens them. The product's exception
 ' boxes are shown (show_error, as it ships) for the job tried.
 <Collection("db")>
-Public Class Issue74GridTests
+Public Class ProfileWorkflowGridsTests
     Implements IDisposable
 
     Public Sub New(fx As SqlServerFixture)

@@ -3,7 +3,7 @@ Imports Server_Application
 
 ' Issue 88: the audit trail's results window names each event as the tab's Events list does, under readable captions.
 <Collection("db")>
-Public Class Issue88AuditNamesTests
+Public Class AuditEventNamesTests
     Public Sub New(fx As SqlServerFixture)
         Connect(fx)
     End Sub

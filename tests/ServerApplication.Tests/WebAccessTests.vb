@@ -3,7 +3,7 @@ Imports Server_Application
 
 ' Issue 89, item 2: the user dialog gives a user web access (USERMASTER.ALLOWWEBACCESS, which the web's login asks for).
 <Collection("db")>
-Public Class Issue89WebAccessTests
+Public Class WebAccessTests
     Public Sub New(fx As SqlServerFixture)
         Connect(fx)
     End Sub

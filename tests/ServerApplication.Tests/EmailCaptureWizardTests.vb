@@ -3,7 +3,7 @@ Imports Server_Application
 
 ' Issue 79: the e-mail capture wizards move by Next and Previous only.
 <Collection("db")>
-Public Class Issue79WizardTests
+Public Class EmailCaptureWizardTests
     Public Sub New(fx As SqlServerFixture)
         Connect(fx)
     End Sub

@@ -3,7 +3,7 @@ Imports Server_Application
 
 ' Issue 136: e-mail capture jobs and their rules as the E-mail Capture tab adds and edits them.
 <Collection("db")>
-Public Class Issue136EmailCaptureTests
+Public Class EmailCaptureTests
     Public Sub New(fx As SqlServerFixture)
         Connect(fx)
     End Sub

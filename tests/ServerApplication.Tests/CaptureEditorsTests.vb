@@ -4,7 +4,7 @@ Imports Server_Application
 ' Issue 74: a capture rule's Profile list opened by its button right after a folder was picked with "...", and the
 ' watch folder wizard's index picker with its check boxes.
 <Collection("db")>
-Public Class Issue74EditorsTests
+Public Class CaptureEditorsTests
     Public Sub New(fx As SqlServerFixture)
         Connect(fx)
     End Sub

@@ -5,7 +5,7 @@ Imports Server_Application
 ' Issue 74, more of the grid: the watch folder wizard's index rows as values are typed into them, and rows picked with
 ' Ctrl and Shift in the profile dialog, as the Server Manager opens them.
 <Collection("db")>
-Public Class Issue74GridMoreTests
+Public Class IndexGridRowsTests
     Public Sub New(fx As SqlServerFixture)
         Connect(fx)
     End Sub
