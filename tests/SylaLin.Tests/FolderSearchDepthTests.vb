@@ -3,7 +3,7 @@ Imports SylaLin
 
 ' Issue 97, item 1: a folder picked in the scanning station's Folder search, at any depth.
 <Collection("db")>
-Public Class Issue97FolderSearchTests
+Public Class FolderSearchDepthTests
     ' Cabinet Archive 1050 with Invoices 1050, Letters 1050 and, in it, Old 1050. Letters 1050 searched and its result
     ' double-clicked, then Old 1050 (third level), then Invoices 1050, each at the same place in its row, beside the
     ' name: each pick is the filing tree's focused folder.

@@ -3,7 +3,7 @@ Imports SylaLin
 
 ' Issue 94, item 3: the scanning station's Folder search box after a pick and after Clear.
 <Collection("db")>
-Public Class Issue94FolderSearchTextTests
+Public Class FolderSearchTextTests
     ' "ceipts 100" searched, Enter on the result (the pick); a click in the box, the name typed and searched again; then
     ' Clear, a click in the box, typed and searched again: each time the box is emptied by the click and the search
     ' lists the folder.

@@ -2,7 +2,7 @@ Imports SylaLin
 
 ' Issue 75: function HASCHILD, through the scanning station's filing-location tree (its Delete).
 <Collection("db")>
-Public Class Issue75DeleteTests
+Public Class FilingTreeDeleteTests
     ' The folder Main\Invoices\Old letters: a right click's Delete; the confirmation names it, Yes; no other box, the tree
     ' no longer shows it under Invoices, and it is in the recycle bin.
     <Fact>

@@ -2,7 +2,7 @@ Imports SylaLin
 
 ' Issue 83: the scanning station's Folder search (the box above the filing tree, its results in the tree's place).
 <Collection("db")>
-Public Class Issue83FolderSearchTests
+Public Class FolderSearchTests
     ' "ceipts 8" typed into Folder search, its Search button: the results list Receipts 83 with the path it is in, in
     ' place of the filing tree, and Clear shows in the Search button's place; Enter on the result selects
     ' Main\Invoices\Receipts 83 in the filing tree and closes the results. No exception box (show_error, as it ships).

@@ -2,7 +2,7 @@ Imports SylaLin
 
 ''' <summary>The scanner window's page edits and rescans on one scanned document (issue 136).</summary>
 <Collection("db")>
-Public Class Issue136PageEditTests
+Public Class PageEditTests
     Private Shared ReadOnly nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
 
     Private Shared Function C(Of T)(ByVal f As Object, ByVal n As String) As T

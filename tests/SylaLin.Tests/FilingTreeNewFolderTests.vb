@@ -2,7 +2,7 @@ Imports SylaLin
 
 ' Issue 75: function HASCHILD, through the scanning station's filing-location tree.
 <Collection("db")>
-Public Class Issue75FilingTreeTests
+Public Class FilingTreeNewFolderTests
     ' The folder Main\Invoices, not opened yet: a right click's New folder, "Receipts", OK; the tree shows it at once under
     ' Invoices.
     <Fact>

@@ -2,7 +2,7 @@ Imports SylaLin
 
 ' Issue 136: jobs chosen one after another in the scan-job dialog's job list show their own settings.
 <Collection("db")>
-Public Class Issue136ScanJobLookupTests
+Public Class ScanJobLookupTests
     Private Shared ReadOnly nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
 
     Private Shared Function C(Of T)(ByVal f As Object, ByVal n As String) As T
