@@ -7,7 +7,7 @@ Imports AT = dvWFTransitionActions.dvWFTransitionActions.ActionType
 ' Issue 94, item 4: the transition editor's actions grid (018's frmWFStepTransitions holds it at 608x190), used with the
 ' mouse and the keys as a user does.
 <Collection("db")>
-Public Class Issue94TransitionEditorTests
+Public Class TransitionEditorTests
     Public Sub New(fx As SqlServerFixture)
         SqlServerFixture.Scalar("IF NOT EXISTS (SELECT 1 FROM FLAGMASTER WHERE FLAGID=1011) INSERT INTO FLAGMASTER (FLAGID,FLGNAME,FLAGIMAGEID) VALUES (1011,'Paid',2)")
     End Sub
