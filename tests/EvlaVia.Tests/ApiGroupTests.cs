@@ -8,12 +8,12 @@ namespace EvlaVia.Tests
     /// keeps the level the group has, also when it is the highest (every right); a group is created without a
     /// description.</summary>
     [Collection("site")]
-    public class Issue134GroupTests
+    public class ApiGroupTests
     {
         readonly SiteFixture site;
         readonly HttpClient http = new HttpClient { Timeout = System.TimeSpan.FromMinutes(5) };
 
-        public Issue134GroupTests(SiteFixture site) { this.site = site; }
+        public ApiGroupTests(SiteFixture site) { this.site = site; }
 
         string Token() => http.GetStringAsync(site.Url + "ApiToken.ashx?UserID=UR0001&UserName=ADMIN").Result.Trim();
 

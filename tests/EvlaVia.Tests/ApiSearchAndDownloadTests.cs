@@ -6,12 +6,12 @@ namespace EvlaVia.Tests
     /// <summary>Issue 134: the REST API behind a token - the search by modified days without a date range
     /// (Days -99), and a download refused with its reason.</summary>
     [Collection("site")]
-    public class Issue134SearchTests
+    public class ApiSearchAndDownloadTests
     {
         readonly SiteFixture site;
         readonly HttpClient http = new HttpClient { Timeout = System.TimeSpan.FromMinutes(5) };
 
-        public Issue134SearchTests(SiteFixture site) { this.site = site; }
+        public ApiSearchAndDownloadTests(SiteFixture site) { this.site = site; }
 
         string Get(string operation) => http.GetStringAsync(site.Url + "MelranexAPI/" + operation).Result;
 

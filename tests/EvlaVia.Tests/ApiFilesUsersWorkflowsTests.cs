@@ -8,12 +8,12 @@ namespace EvlaVia.Tests
     /// <summary>The REST API behind a token (the licence check refuses its own Login): values and a profile set on a
     /// file, the users, a workflow run's documents, a file imported through the API and the items related to others.</summary>
     [Collection("site")]
-    public class ApiPart2Tests
+    public class ApiFilesUsersWorkflowsTests
     {
         readonly SiteFixture site;
         readonly HttpClient http = new HttpClient { Timeout = System.TimeSpan.FromMinutes(5) };
 
-        public ApiPart2Tests(SiteFixture site) { this.site = site; }
+        public ApiFilesUsersWorkflowsTests(SiteFixture site) { this.site = site; }
 
         string Get(string operation) => http.GetStringAsync(site.Url + "MelranexAPI/" + operation).Result;
 

@@ -7,12 +7,12 @@ namespace EvlaVia.Tests
     /// <summary>Issue 134: at the REST API's two-factor step of the mobile client (DV_VerifyTwoFA) a wrong password
     /// counts as a failed sign-in attempt, as it does at the sign-in itself.</summary>
     [Collection("site")]
-    public class Issue134TwoFactorTests
+    public class ApiTwoFactorTests
     {
         readonly SiteFixture site;
         readonly HttpClient http = new HttpClient { Timeout = System.TimeSpan.FromMinutes(5) };
 
-        public Issue134TwoFactorTests(SiteFixture site) { this.site = site; }
+        public ApiTwoFactorTests(SiteFixture site) { this.site = site; }
 
         /// <summary>Posts a two-factor request (its members in the contract's order) to DV_VerifyTwoFA.</summary>
         string Verify(string userName, string password)
