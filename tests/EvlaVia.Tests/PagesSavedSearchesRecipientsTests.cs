@@ -10,9 +10,9 @@ namespace EvlaVia.Tests
     /// and made again in a post-back, Import > Files' own values per file, the "Items already there" window's OK, and the
     /// signature request's recipients (delete, up, down, a blank name).</summary>
     [Collection("site")]
-    public class PagesW56aTests : SitePage
+    public class PagesSavedSearchesRecipientsTests : SitePage
     {
-        public PagesW56aTests(SiteFixture site) : base(site, redirect: false, hidden: true) { }
+        public PagesSavedSearchesRecipientsTests(SiteFixture site) : base(site, redirect: false, hidden: true) { }
 
         string PageMethod(string name, string json) =>
             http.PostAsync(site.Url + "Main.aspx/" + name, new StringContent(json, System.Text.Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Result;

@@ -8,9 +8,9 @@ namespace EvlaVia.Tests
     /// <summary>Issue 41: a grid row's right click on a document without a profile, Users and groups opened while the
     /// licence server refuses its counts, the new task's send button.</summary>
     [Collection("site")]
-    public class PagesMenusW41Tests : SitePage
+    public class PagesMenusTests : SitePage
     {
-        public PagesMenusW41Tests(SiteFixture site) : base(site, redirect: false, hidden: true, decode: true) { }
+        public PagesMenusTests(SiteFixture site) : base(site, redirect: false, hidden: true, decode: true) { }
 
         [Fact]
         public void ARightClickOnADocumentWithoutAProfileBuildsItsMenu()

@@ -9,9 +9,9 @@ namespace EvlaVia.Tests
     /// <summary>Public shares (SharedLinkConfig, ShareLink) and signature requests (CreateSignRequest, the outside
     /// signer's SignRequest/WebForm1) over HTTP.</summary>
     [Collection("site")]
-    public class PagesPart3cTests : SitePage
+    public class PagesSharesSignRequestsTests : SitePage
     {
-        public PagesPart3cTests(SiteFixture site) : base(site, redirect: false, hidden: true) { }
+        public PagesSharesSignRequestsTests(SiteFixture site) : base(site, redirect: false, hidden: true) { }
 
         /// <summary>ADMIN makes a public link of the file (SharedLinkConfig, "SHARE"); its token, from the link shown.</summary>
         string Share(string fileId, Dictionary<string, string> options)

@@ -9,9 +9,9 @@ namespace EvlaVia.Tests
     /// <summary>A share link's Remember me, a request link's upload rules and success page, e-forms Themes' chosen theme,
     /// and an import whose file name the folder already holds.</summary>
     [Collection("site")]
-    public class PagesW50bTests : SitePage
+    public class PagesLinksThemesImportTests : SitePage
     {
-        public PagesW50bTests(SiteFixture site) : base(site, redirect: false, hidden: true) { }
+        public PagesLinksThemesImportTests(SiteFixture site) : base(site, redirect: false, hidden: true) { }
 
         [Fact]
         public void AShareLinksRememberedVisitorFindsThePasswordFilledInOnTheNextVisit()

@@ -7,9 +7,9 @@ namespace EvlaVia.Tests
     /// <summary>The Versions window (VersionViewer, GETALL 7) lists a document's current and kept versions, shows a
     /// version's note (VersionNote) and deletes a kept version (issue 66).</summary>
     [Collection("site")]
-    public class PagesW66Tests : SitePage
+    public class PagesVersionsWindowTests : SitePage
     {
-        public PagesW66Tests(SiteFixture site) : base(site, redirect: false, hidden: true) { }
+        public PagesVersionsWindowTests(SiteFixture site) : base(site, redirect: false, hidden: true) { }
 
         [Fact]
         public void TheVersionsWindowListsTheCurrentAndTheKeptVersionsAndDeletesAKeptOne()

@@ -10,9 +10,9 @@ namespace EvlaVia.Tests
     /// <summary>The import and folder pages over HTTP (issue 23): files uploaded into a folder the way the explorer's
     /// drag-and-drop does (UploadFile.aspx, FileUpload.ashx), then renamed (Rename.aspx) with its duplicate-name rule; a cabinet created (NewCabinet.aspx) and renamed.</summary>
     [Collection("site")]
-    public class PagesPart2Tests : SitePage
+    public class PagesImportFoldersTests : SitePage
     {
-        public PagesPart2Tests(SiteFixture site) : base(site)
+        public PagesImportFoldersTests(SiteFixture site) : base(site)
         {
             Login();
         }

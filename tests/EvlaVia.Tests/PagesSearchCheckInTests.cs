@@ -12,9 +12,9 @@ namespace EvlaVia.Tests
     /// (ImportNewVersion.aspx) and downloaded, the new content and the kept version (DownloadFile.aspx) listed in
     /// VersionViewer.aspx.</summary>
     [Collection("site")]
-    public class PagesPart2bTests : SitePage
+    public class PagesSearchCheckInTests : SitePage
     {
-        public PagesPart2bTests(SiteFixture site) : base(site)
+        public PagesSearchCheckInTests(SiteFixture site) : base(site)
         {
             Login();
         }

@@ -8,9 +8,9 @@ namespace EvlaVia.Tests
 {
     /// <summary>The site's workflow pages over HTTP: starting a workflow on a document and acting on its step.</summary>
     [Collection("site")]
-    public class PagesPart3bTests : SitePage
+    public class PagesWorkflowStepTests : SitePage
     {
-        public PagesPart3bTests(SiteFixture site) : base(site, redirect: false, hidden: true, decode: true) { }
+        public PagesWorkflowStepTests(SiteFixture site) : base(site, redirect: false, hidden: true, decode: true) { }
 
         [Fact]
         public void AUserStartsAWorkflowOnADocumentAndActsOnItsStep()

@@ -8,9 +8,9 @@ namespace EvlaVia.Tests
 {
     /// <summary>The site's administration, shared-link, workflow, signature-request and e-form pages over HTTP.</summary>
     [Collection("site")]
-    public class PagesPart3Tests : SitePage
+    public class PagesAdministrationTests : SitePage
     {
-        public PagesPart3Tests(SiteFixture site) : base(site, redirect: false, decode: true) { }
+        public PagesAdministrationTests(SiteFixture site) : base(site, redirect: false, decode: true) { }
 
         [Fact]
         public void AdminAddsAGroupAndASecondOfTheSameNameIsRefused()

@@ -8,9 +8,9 @@ namespace EvlaVia.Tests
     /// <summary>Issue 56 (7-9): a workflow made in the Server Manager offered in a document's row menu, the workflow
     /// grid's menu (cancel, take ownership, priority), the search results' icons, a numeric index saved with its format.</summary>
     [Collection("site")]
-    public class PagesW56bTests : SitePage
+    public class PagesWorkflowGridMenuTests : SitePage
     {
-        public PagesW56bTests(SiteFixture site) : base(site, redirect: false, hidden: true, decode: true) { Login(); }
+        public PagesWorkflowGridMenuTests(SiteFixture site) : base(site, redirect: false, hidden: true, decode: true) { Login(); }
 
         /// <summary>A document of profile PROFILE, and a workflow for that profile (one step, one closing action) saved as
         /// the Server Manager's workflow dialog saves it: started by everyone (GR0000).</summary>

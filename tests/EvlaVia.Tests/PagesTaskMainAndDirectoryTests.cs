@@ -5,9 +5,9 @@ namespace EvlaVia.Tests
     /// <summary>Issue 41 from Main's menus: the last current task filed from TaskMain's toolbar, and the Active Directory
     /// listing that Users and groups' Add opens once the Active Directory settings are on.</summary>
     [Collection("site")]
-    public class PagesMenusW41bTests : SitePage
+    public class PagesTaskMainAndDirectoryTests : SitePage
     {
-        public PagesMenusW41bTests(SiteFixture site) : base(site, redirect: false, hidden: true, decode: true) { }
+        public PagesTaskMainAndDirectoryTests(SiteFixture site) : base(site, redirect: false, hidden: true, decode: true) { }
 
         [Fact]
         public void TheLastCurrentTaskIsFiledWithoutAnError()

@@ -5,9 +5,9 @@ namespace EvlaVia.Tests
     /// <summary>Issue 41: an external user made and edited in Users and groups' window (its New stops at the licence's
     /// external-user count, as the code has it), and an e-mail sent from a template of a row's menu.</summary>
     [Collection("site")]
-    public class PagesW41aTests : SitePage
+    public class PagesExternalUserEmailTemplateTests : SitePage
     {
-        public PagesW41aTests(SiteFixture site) : base(site, redirect: false, hidden: true, decode: true) { }
+        public PagesExternalUserEmailTemplateTests(SiteFixture site) : base(site, redirect: false, hidden: true, decode: true) { }
 
         [Fact]
         public void AnExternalUserIsMadeWithAFolderAndEdited()

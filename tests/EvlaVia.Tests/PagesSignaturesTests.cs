@@ -9,9 +9,9 @@ namespace EvlaVia.Tests
 {
     /// <summary>The explorer's workflow list chosen in the tree; a user's signature saved; a signing in the signature log.</summary>
     [Collection("site")]
-    public class PagesPart3dTests : SitePage
+    public class PagesSignaturesTests : SitePage
     {
-        public PagesPart3dTests(SiteFixture site) : base(site, redirect: false, hidden: true, decode: true) { }
+        public PagesSignaturesTests(SiteFixture site) : base(site, redirect: false, hidden: true, decode: true) { }
 
         [Fact]
         public void AWorkflowListChosenInTheTreeFillsTheWorkflowGrid()

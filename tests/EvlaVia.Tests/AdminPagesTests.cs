@@ -6,9 +6,9 @@ namespace EvlaVia.Tests
     /// <summary>Issue 104, items 4-7: About (the toolbar's logo), the e-mail settings and the profiles and indexes (Admin),
     /// find duplicates and a folder's files count (with the analytics tools) open from the explorer's places.</summary>
     [Collection("site")]
-    public class Issue104AdminPagesTests : SitePage
+    public class AdminPagesTests : SitePage
     {
-        public Issue104AdminPagesTests(SiteFixture site) : base(site) { }
+        public AdminPagesTests(SiteFixture site) : base(site) { }
 
         [Fact]
         public void TheLogoOpensAboutWithItsTexts()

@@ -6,9 +6,9 @@ namespace EvlaVia.Tests
     /// the description the panel showed; a search result shows its version; Import opens nothing on the Repository node,
     /// where it is switched off (issue 69).</summary>
     [Collection("site")]
-    public class PagesW69Tests : SitePage
+    public class PagesImportPanelTests : SitePage
     {
-        public PagesW69Tests(SiteFixture site) : base(site, redirect: false, hidden: true) { }
+        public PagesImportPanelTests(SiteFixture site) : base(site, redirect: false, hidden: true) { }
 
         [Fact]
         public void AFileAddedAfterTheProfileWasPickedIsFiledWithTheProfileTheValuesAndTheDescriptionShown()

@@ -6,9 +6,9 @@ namespace EvlaVia.Tests
     /// <summary>Issue 50 (1-7 and the other faults): Main's menus, a folder's profiles, captions, relations, images, a
     /// folder deleted from the tree, a new status, a new index.</summary>
     [Collection("site")]
-    public class PagesW50aTests : SitePage
+    public class PagesMenusCaptionsTests : SitePage
     {
-        public PagesW50aTests(SiteFixture site) : base(site, hidden: true, decode: true) { Login(); }
+        public PagesMenusCaptionsTests(SiteFixture site) : base(site, hidden: true, decode: true) { Login(); }
 
         [Fact]
         public void MainsRowMenuIsMovedInToFitTheWindow()

@@ -9,9 +9,9 @@ namespace EvlaVia.Tests
     /// <summary>Advanced search by a date or a number index, a saved search run from Main's tree and refined, a version
     /// note typed in the "Items already there" window, and the workflow grid after a step's action (issue 61).</summary>
     [Collection("site")]
-    public class PagesW61Tests : SitePage
+    public class PagesAdvancedSearchRefineTests : SitePage
     {
-        public PagesW61Tests(SiteFixture site) : base(site, redirect: false, hidden: true) { }
+        public PagesAdvancedSearchRefineTests(SiteFixture site) : base(site, redirect: false, hidden: true) { }
 
         string File61(string name, string index, string value)
         {
