@@ -1,0 +1,25 @@
+using System;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>Issue 112, 1: a PDF's preview. pdfblob sends the PDF as an attachment, which a frame set to its address
+    /// downloads; ViewPdf's showFile frames the browser's copy (a blob typed application/pdf). A check of the page's
+    /// served script, as the browser is not run here.</summary>
+    [Collection("site")]
+    public class PdfPreviewTests : SitePage
+    {
+        public PdfPreviewTests(SiteFixture site) : base(site) { }
+
+        [Fact]
+        public void ViewPdfFramesTheBrowsersCopyOfWhatPdfblobSends()
+        {
+            LoginToExplorer();
+            string id = Upload("UploadFile.aspx?FolderID=FD00000001", "view112.pdf", "%PDF-1.4 view112"), blob = "pdfblob.aspx?FID=" + id + "&FNAME=view112.pdf";
+            Assert.Equal("%PDF-1.4 view112", Get(blob));
+            string page = Get("ViewPdf.aspx?file=" + Uri.EscapeDataString(blob));
+            Assert.Contains("showFile('pdfblob.aspx?FID=" + id, page);
+            Assert.Matches(@"function showFile\(file\) {[^}]*fetch\(file\)[^\n]*f\.src = URL\.createObjectURL\(new Blob\(\[b\], { type: 'application/pdf' }\)\)", page);
+        }
+    }
+}

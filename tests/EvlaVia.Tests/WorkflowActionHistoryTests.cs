@@ -1,0 +1,60 @@
+using System.Collections.Generic;
+using System.Net;
+using System.Net.Http;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace EvlaVia.Tests
+{
+    /// <summary>Issue 90: a document attached when taking a workflow step is stored with the action; the workflow
+    /// history names who started the workflow and how.</summary>
+    [Collection("site")]
+    public class WorkflowActionHistoryTests : SitePage
+    {
+        public WorkflowActionHistoryTests(SiteFixture site) : base(site, redirect: false, hidden: true) { }
+
+        /// <summary>ADMIN starts the one-step workflow WF000009nn on a new file FL000009nn (WFInitiate's "COMMIT"); the
+        /// instance's id.</summary>
+        string Start(string n)
+        {
+            LoginToExplorer();
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000" + n + "', 'contract" + n + ".txt', '', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x74657874, 'N')");
+            Sql("INSERT INTO WFMASTER (WFID, WFNAME, WFDESC, CREATEDBY, MANAGERS, WATCHERS) VALUES ('WF00000" + n + "', 'Review " + n + "', '', 'UR0001', 'UR0001', '')");
+            Sql("INSERT INTO WFSTEPS (STEPID, WFID, ORDERNO, STEPNAME, STEPINSTRUCTIONS, PARTICIPANTS, DUEBY, REFDOCIDS) VALUES ('ST00000" + n + "', 'WF00000" + n + "', 1, 'Review', 'Review it', 'UR0001', 2, '')");
+            Sql("INSERT INTO WFSTEPTRANSITIONS (TRANSID, STEPID, ORDERNO, ACTIONNAME, COMPLETESWF, MOVESTOSTEP) VALUES ('TR00000" + n + "', 'ST00000" + n + "', 1, 'Reviewed', 1, '')");
+            string page = "WFInitiate.aspx?WFID=WF00000" + n + "&DOCID=FL00000" + n;
+            Post(page, Get(page), new Dictionary<string, string> { { "__EVENTARGUMENT", "COMMIT" }, { "txtComments", "Please review" } });
+            return Sql("SELECT INSTANCEID FROM WFINSTANCEMASTER WHERE WFID = 'WF00000" + n + "'").ToString();
+        }
+
+        [Fact]
+        public void ADocumentAttachedWhenTakingAStepIsStoredWithTheAction()
+        {
+            string instance = Start("921");
+            string page = "WFProcess.aspx?WFID=" + instance + "&TREETAG=WFLOWMW&TRANSID=TR00000921";
+            string form = Get(page);
+            // the file chosen in the attachment box goes with the form (its onchange posts it back) ...
+            var upload = new MultipartFormDataContent();
+            foreach (Match m in Regex.Matches(form, "<input[^>]*type=\"hidden\"[^>]*>"))
+                upload.Add(new StringContent(WebUtility.HtmlDecode(Regex.Match(m.Value, "value=\"([^\"]*)\"").Groups[1].Value)), WebUtility.HtmlDecode(Regex.Match(m.Value, "name=\"([^\"]*)\"").Groups[1].Value));
+            upload.Add(new ByteArrayContent(System.Text.Encoding.UTF8.GetBytes("review notes")), "ASPxUploadControl1", "review-notes-0921.txt");
+            string uploaded = http.PostAsync(site.Url + page, upload).Result.Content.ReadAsStringAsync().Result;
+            // ... and the upload's answer is handed to the step's attachments, as the control's FileUploadComplete does
+            string data = Regex.Unescape(Regex.Match(WebUtility.HtmlDecode(uploaded), "\"callbackData\":\"([^\"]+)\"").Groups[1].Value);
+            Assert.EndsWith("-site/Upload/review-notes-0921.txt", data.Split('|')[1]);   // kept in the site's Upload folder (SiteFixture's site)
+            string attached = Post(page, uploaded, "__EVENTARGUMENT", "AttachFiles##" + data);
+            Post(page, attached, "__EVENTARGUMENT", "COMMIT##TR00000921##", "txtComment", "Notes attached");
+            string file = Sql("SELECT ATTACHDOCSID FROM WFUSERACTIONS WHERE TRANSID = 'TR00000921'").ToString();
+            Assert.Equal("review-notes-0921.txt", Sql("SELECT FILENAME FROM CONTAINER WHERE FILEID = '" + file + "'"));
+            Assert.Equal("review-notes-0921.txt", Sql("SELECT ATTACHDOCSNAME_LOG FROM WFUSERACTIONS WHERE TRANSID = 'TR00000921'"));   // the histories' name
+        }
+
+        [Fact]
+        public void TheHistoryNamesWhoStartedTheWorkflowAndHow()
+        {
+            string instance = Start("922");
+            string history = Get("WF_WorkFlowHistory.aspx?INSTANCEID=" + instance + "&FILEID=FL00000922&FILENAME=contract922.txt");
+            Assert.Contains("\"lblInitiatedBy\":\"User (ADMIN)\"", WebUtility.HtmlDecode(history));
+        }
+    }
+}
