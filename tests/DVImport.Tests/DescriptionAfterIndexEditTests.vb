@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports DevExpress.XtraEditors
 Imports DVImport
 
-' Issue 94, item 5: the import dialog's Description typed right after an index value's edit.
+' The import dialog's Description typed right after an index value's edit.
 <Collection("db")>
 Public Class DescriptionAfterIndexEditTests
     Private Shared Sub Wait(ByVal ticks As Integer)

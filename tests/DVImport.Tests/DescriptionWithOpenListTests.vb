@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports DevExpress.XtraEditors
 Imports DVImport
 
-' Issue 97, item 3: the import dialog's Description clicked while an index cell's list of values is open.
+' The import dialog's Description clicked while an index cell's list of values is open.
 <Collection("db")>
 Public Class DescriptionWithOpenListTests
     Private Shared Sub Wait(ByVal ticks As Integer)

@@ -1,6 +1,6 @@
 Imports DVImport
 
-' Issue 103: Cancel in the import dialog before a destination is picked.
+' Cancel in the import dialog before a destination is picked.
 <Collection("db")>
 Public Class ImportCancelTests
     ' Two files sent (SENDTODVSB), no destination picked, Cancel: the dialog closes with no message box (errors shown,

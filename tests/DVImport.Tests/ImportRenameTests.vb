@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports DevExpress.XtraEditors
 Imports DVImport
 
-' Issue 79: files renamed in the import dialog's list before their destination and profile are picked.
+' Files renamed in the import dialog's list before their destination and profile are picked.
 <Collection("db")>
 Public Class ImportRenameTests
     ' draft79.txt and memo79.txt, each renamed (Rename, the name typed and Enter), then the destination Invoices, for the

@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports DevExpress.XtraEditors
 Imports DVImport
 
-' Issue 103, item 2: Escape in an index cell of the import dialog being edited.
+' Escape in an index cell of the import dialog being edited.
 <Collection("db")>
 Public Class IndexCellEscapeTests
     ' A file, destination Invoices (profile General, its text index Reference, REF-1 by default): a click into Reference's

@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports DVImport
 
-' Issue 79: the destination's profile maps the description and notes from its index values (no file-name mapping).
+' The destination's profile maps the description and notes from its index values (no file-name mapping).
 <Collection("db")>
 Public Class MappedTitleTests
     ' mapped79.txt renamed to kept79, then the destination Invoices (profile General, Reference REF-1) and Import: the
