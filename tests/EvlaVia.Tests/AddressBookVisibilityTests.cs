@@ -3,7 +3,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 108, item 1: an address-book entry's VISIBILITY is 1 for "Only me" (the list's Private), 0 for
+    /// <summary>An address-book entry's VISIBILITY is 1 for "Only me" (the list's Private), 0 for
     /// "Everyone", whom the other users' lists show.</summary>
     [Collection("site")]
     public class AddressBookVisibilityTests : SitePage

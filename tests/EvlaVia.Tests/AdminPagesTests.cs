@@ -3,7 +3,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 104, items 4-7: About (the toolbar's logo), the e-mail settings and the profiles and indexes (Admin),
+    /// <summary>About (the toolbar's logo), the e-mail settings and the profiles and indexes (Admin),
     /// find duplicates and a folder's files count (with the analytics tools) open from the explorer's places.</summary>
     [Collection("site")]
     public class AdminPagesTests : SitePage

@@ -6,7 +6,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 121: Properties > Alerts stores a new alert (OK), shows it read-only and deletes it ("Delete alert"); an
+    /// <summary>Properties > Alerts stores a new alert (OK), shows it read-only and deletes it ("Delete alert"); an
     /// alert New cabinet stored with no time opens; Delete and Delete from recycle bin are read and written at their places.</summary>
     [Collection("site")]
     public class AlertTests : SitePage
@@ -54,7 +54,7 @@ namespace EvlaVia.Tests
                 // Delete alert posts the alert's id; the tab is then ready for a new one
                 form = Post(url, form, "__EVENTARGUMENT", "DelAlerts##" + Field(form, "hdnEmailAlertName"));
                 Assert.Equal(0, (int)Sql("SELECT COUNT(*) FROM EMAILALERTSETTINGS WHERE FILEFOLDERID = '" + cabinet + "'"));
-                Assert.Equal(0, (int)Sql("SELECT COUNT(*) FROM EMAILALERTEVENTS WHERE EMAILALERTID = '" + Field(form, "hdnEmailAlertName") + "'"));   // its queue goes with it (issue 124)
+                Assert.Equal(0, (int)Sql("SELECT COUNT(*) FROM EMAILALERTEVENTS WHERE EMAILALERTID = '" + Field(form, "hdnEmailAlertName") + "'"));   // its queue goes with it
                 Assert.Empty(Ticked(form, "chkAlert"));
             }
             finally { Restore(); }

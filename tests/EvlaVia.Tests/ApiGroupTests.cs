@@ -4,7 +4,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 134: the REST API's CreateUpdateGroup. An update that does not name the group's security level
+    /// <summary>The REST API's CreateUpdateGroup. An update that does not name the group's security level
     /// keeps the level the group has, also when it is the highest (every right); a group is created without a
     /// description.</summary>
     [Collection("site")]

@@ -3,7 +3,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 134: the REST API behind a token - the search by modified days without a date range
+    /// <summary>The REST API behind a token - the search by modified days without a date range
     /// (Days -99), and a download refused with its reason.</summary>
     [Collection("site")]
     public class ApiSearchAndDownloadTests

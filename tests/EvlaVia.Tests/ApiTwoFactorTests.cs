@@ -4,7 +4,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 134: at the REST API's two-factor step of the mobile client (DV_VerifyTwoFA) a wrong password
+    /// <summary>At the REST API's two-factor step of the mobile client (DV_VerifyTwoFA) a wrong password
     /// counts as a failed sign-in attempt, as it does at the sign-in itself.</summary>
     [Collection("site")]
     public class ApiTwoFactorTests

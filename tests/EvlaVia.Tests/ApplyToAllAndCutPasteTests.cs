@@ -3,7 +3,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 87: Import > Files' Apply to all with a profile gives every file the panel's values (the first
+    /// <summary>Import > Files' Apply to all with a profile gives every file the panel's values (the first
     /// version's note: "Original file"); files and a folder cut from a folder are pasted into another by the grid's
     /// callback, as Main's script sends it.</summary>
     [Collection("site")]

@@ -4,7 +4,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 124: an item's audit template decides which of its events the audit trail records; New cabinet's
+    /// <summary>An item's audit template decides which of its events the audit trail records; New cabinet's
     /// "Audit Template" tick, set again, posts auditChecked.</summary>
     [Collection("site")]
     public class AuditTemplateTests : SitePage

@@ -2,7 +2,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 89 (1): the audit trail's page shows its error, not silently empty lists and an empty grid.</summary>
+    /// <summary>The audit trail's page shows its error, not silently empty lists and an empty grid.</summary>
     [Collection("site")]
     public class AuditTrailErrorTests : SitePage
     {

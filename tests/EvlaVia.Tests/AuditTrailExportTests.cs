@@ -2,7 +2,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 89 (1): the web's audit trail lists the events and exports what it lists.</summary>
+    /// <summary>The web's audit trail lists the events and exports what it lists.</summary>
     [Collection("site")]
     public class AuditTrailExportTests : SitePage
     {

@@ -4,7 +4,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 118, 2: a cabinet made with New cabinet's "Audit Template" cleared has an audit id of its own with the
+    /// <summary>A cabinet made with New cabinet's "Audit Template" cleared has an audit id of its own with the
     /// events shown (View and Delete), which Properties > Audit shows as its own, also once changed there; an event in it (a rename)
     /// is recorded.</summary>
     [Collection("site")]

@@ -3,7 +3,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 118, 1: a cabinet made with New cabinet (its Security part not opened) opens in Properties > Security
+    /// <summary>A cabinet made with New cabinet (its Security part not opened) opens in Properties > Security
     /// as its own rights (Custom), and a user edited and then removed there is saved in its own id.</summary>
     [Collection("site")]
     public class CabinetPropertiesSecurityTests : SitePage

@@ -7,7 +7,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 94 (1, 2): a cabinet's sections added and edited (New cabinet, a folder's Properties); the audit
+    /// <summary>A cabinet's sections added and edited (New cabinet, a folder's Properties); the audit
     /// trail's Select All.</summary>
     [Collection("site")]
     public class CabinetSectionsTests : SitePage

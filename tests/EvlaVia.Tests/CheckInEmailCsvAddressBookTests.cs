@@ -6,7 +6,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 105, items 5-8: the windows that first-commit pages give a place: a task's check-in request, the
+    /// <summary>The windows that first-commit pages give a place: a task's check-in request, the
     /// e-mail sender's body, index values from a file, the address book's entries.</summary>
     [Collection("site")]
     public class CheckInEmailCsvAddressBookTests : SitePage

@@ -3,7 +3,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 86: a transition with Convert to PDF, taken in the task (WFProcess), gives the instance's document a
+    /// <summary>A transition with Convert to PDF, taken in the task (WFProcess), gives the instance's document a
     /// PDF version, as the workflow's own start and cancel conversions do.</summary>
     [Collection("site")]
     public class ConvertToPdfTests : SitePage

@@ -2,7 +2,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 98 item 4: the document picker in a page's pop-up (the start window's Add, a transition's Relate
+    /// <summary>The document picker in a page's pop-up (the start window's Add, a transition's Relate
     /// with): its Close hides that pop-up, and its Select with nothing picked hands on nothing and closes it.</summary>
     [Collection("site")]
     public class DocumentPickerCloseTests : SitePage

@@ -5,7 +5,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 101, item 3: the workflow window's and the transition window's Save ask the pages' own checks
+    /// <summary>The workflow window's and the transition window's Save ask the pages' own checks
     /// (IsDuplicateWorkflow, IsDuplicateTransition) before they post their save.</summary>
     [Collection("site")]
     public class DuplicateWorkflowNameTests : SitePage

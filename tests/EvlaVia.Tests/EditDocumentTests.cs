@@ -6,7 +6,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 104, 2: a document edited in the browser from the row menu's Edit: Main's page methods take a
+    /// <summary>A document edited in the browser from the row menu's Edit: Main's page methods take a
     /// spreadsheet (CanEditInMelranex) and refuse a PDF; EditDocument's Save keeps the content so far as a version and
     /// makes the change the file's.</summary>
     [Collection("site")]

@@ -8,7 +8,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 108, item 2: the e-mail settings' Test and Broadcast send through the suite's sender with the saved
+    /// <summary>The e-mail settings' Test and Broadcast send through the suite's sender with the saved
     /// SMTP settings, to the project's mail stand-in (scripts/mailservers.sh), and say why a send failed.</summary>
     [Collection("site")]
     public class EmailTestAndBroadcastTests : SitePage, IDisposable

@@ -6,7 +6,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 109, 2: the explorer's menu asks Main's CheckFileFolderRights before a delete or a change of owner
+    /// <summary>The explorer's menu asks Main's CheckFileFolderRights before a delete or a change of owner
     /// (their post-back and pages ask none): BRENNA (here BRENNA109, as PopupAlertsTests has a BRENNA), with list,
     /// preview and read on "Locked", is refused there with the code's message, and deletes in "Open" (every right).</summary>
     [Collection("site")]

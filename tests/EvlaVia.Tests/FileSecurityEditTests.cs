@@ -2,7 +2,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 115, 1: a file on its folder's rights, in Properties, Security, set to Custom: one user's rights edited
+    /// <summary>A file on its folder's rights, in Properties, Security, set to Custom: one user's rights edited
     /// (Edit Security's answer) to list, preview and read, a group removed (Remove Security), saved as the file's own.</summary>
     [Collection("site")]
     public class FileSecurityEditTests : SitePage

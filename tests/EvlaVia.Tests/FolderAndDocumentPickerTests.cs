@@ -3,7 +3,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 93: the folder picker (DocumentBrowser openmode 1) lists a cabinet's folders; the start window's
+    /// <summary>The folder picker (DocumentBrowser openmode 1) lists a cabinet's folders; the start window's
     /// Add (WFInitiate) takes the documents the document picker posts.</summary>
     [Collection("site")]
     public class FolderAndDocumentPickerTests : SitePage
@@ -39,7 +39,7 @@ namespace EvlaVia.Tests
             Assert.Equal("FL00000964,FL00000965", Sql("SELECT DOCIDS FROM WFINSTANCEMASTER WHERE WFID = 'WF00000964'"));
         }
 
-        // issue 132: started with one instance per document, each instance logs its own document's name
+        // started with one instance per document, each instance logs its own document's name
         [Fact]
         public void OneInstancePerDocumentLogsEachDocumentsOwnName()
         {

@@ -2,7 +2,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 112, 3: a folder's Properties, Security, own rights saved twice keep one Administrators row (not the
+    /// <summary>A folder's Properties, Security, own rights saved twice keep one Administrators row (not the
     /// Administrator row the grid adds) and open again as the folder's own rights.</summary>
     [Collection("site")]
     public class FolderOwnRightsTests : SitePage

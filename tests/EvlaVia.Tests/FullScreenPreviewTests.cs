@@ -2,7 +2,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 104, 3: the preview's Full screen opens previewdoc with the document previewed (MODE its height):
+    /// <summary>The preview's Full screen opens previewdoc with the document previewed (MODE its height):
     /// a text document and a spreadsheet are shown in full.</summary>
     [Collection("site")]
     public class FullScreenPreviewTests : SitePage

@@ -3,7 +3,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 112, 2: Options' "Log out when the browser is idle": the tick enables the minutes box on the client,
+    /// <summary>Options' "Log out when the browser is idle": the tick enables the minutes box on the client,
     /// OK stores the minutes ticked and 0 unticked and hands them to the explorer, Options shows them again.</summary>
     [Collection("site")]
     public class IdleLogoutOptionTests : SitePage

@@ -2,7 +2,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 76: Import > Files files a file with no profile with the panel's description, notes, flag and
+    /// <summary>Import > Files files a file with no profile with the panel's description, notes, flag and
     /// workflow ("Apply to all" too); a profile given to a file in Properties starts the workflow it triggers, once.</summary>
     [Collection("site")]
     public class ImportAndProfileWorkflowTests : SitePage

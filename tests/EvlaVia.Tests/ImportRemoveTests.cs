@@ -2,7 +2,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 84 (1): Import > Files, a file's Remove takes it from the list (a file with no profile, which has no
+    /// <summary>Import > Files, a file's Remove takes it from the list (a file with no profile, which has no
     /// table of index values), and Import files the others only.</summary>
     [Collection("site")]
     public class ImportRemoveTests : SitePage

@@ -2,7 +2,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 115, 3: a folder set back to its parent's rights takes the files and subfolders below it that were on
+    /// <summary>A folder set back to its parent's rights takes the files and subfolders below it that were on
     /// its id; a file with an id of its own keeps it. A folder made in a folder is on its parent's id.</summary>
     [Collection("site")]
     public class InheritedFolderRightsTests : SitePage

@@ -4,7 +4,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 109, 1: the explorer's Log out (callbackMain's LOGOUT, then logout.aspx), the idle log-out (Main's
+    /// <summary>The explorer's Log out (callbackMain's LOGOUT, then logout.aspx), the idle log-out (Main's
     /// killSession) and the tab closed (Logout_TabClose) end the session: Main.aspx then opens the login page.</summary>
     [Collection("site")]
     public class LogoutTests : SitePage

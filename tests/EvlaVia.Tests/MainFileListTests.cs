@@ -4,7 +4,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 94 items 7 and 8: a favourite document's row gives the explorer's script its file (Download, the
+    /// <summary>A favourite document's row gives the explorer's script its file (Download, the
     /// row menu); a click on a column header of the file list sorts it by Main's rules, a second click the other way.</summary>
     [Collection("site")]
     public class MainFileListTests : SitePage

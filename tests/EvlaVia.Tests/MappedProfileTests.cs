@@ -2,7 +2,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 75: function GETID_BYNAMEPATH, through a document's Profile window (ViewProfile) with the profile
+    /// <summary>Function GETID_BYNAMEPATH, through a document's Profile window (ViewProfile) with the profile
     /// Matter, whose base location (Matters\Clients) and dynamic location (its index Client) are mapped.</summary>
     [Collection("site")]
     public class MappedProfileTests : SitePage
@@ -34,7 +34,7 @@ namespace EvlaVia.Tests
             Assert.Equal("1", Sql("SELECT COUNT(*) FROM FOLDERSTRUCTURE WHERE FOLDERNAME = 'Acme'").ToString());
         }
 
-        // issue 132: a folder's profile whose mapping writes the notes, saved on a folder with notes: the new note is put
+        // a folder's profile whose mapping writes the notes, saved on a folder with notes: the new note is put
         // above the earlier ones, which are kept.
         [Fact]
         public void MappedNotesKeepAFoldersEarlierNotes()

@@ -3,7 +3,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 115, 2: a new cabinet's Security part (Add, Remove through AddSecurity's answer) stores exactly its
+    /// <summary>A new cabinet's Security part (Add, Remove through AddSecurity's answer) stores exactly its
     /// rows; one made after another item's Properties > Security, its own part not opened, has the default rows.</summary>
     [Collection("site")]
     public class NewCabinetSecurityTests : SitePage

@@ -4,7 +4,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 105 item 2: a transition's Others opens WFNonmemberEmail with the addresses it holds (hdnEmail); the
+    /// <summary>A transition's Others opens WFNonmemberEmail with the addresses it holds (hdnEmail); the
     /// list its OK hands back is saved with the transition and shown again when the transition is reopened.</summary>
     [Collection("site")]
     public class NonmemberEmailTests : SitePage

@@ -2,7 +2,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 112 item 4: a task's note window refuses Save with the note empty before it posts, as its Save
+    /// <summary>A task's note window refuses Save with the note empty before it posts, as its Save
     /// button runs the page's client validation ("Enter the note.") first, as a WebForms button does.</summary>
     [Collection("site")]
     public class NoteValidationTests : SitePage

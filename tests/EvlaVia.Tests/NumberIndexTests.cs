@@ -2,7 +2,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 80 (3): letters typed in a number index leave its stored number.</summary>
+    /// <summary>Letters typed in a number index leave its stored number.</summary>
     [Collection("site")]
     public class NumberIndexTests : SitePage
     {

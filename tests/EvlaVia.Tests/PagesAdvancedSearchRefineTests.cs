@@ -7,7 +7,7 @@ using Xunit;
 namespace EvlaVia.Tests
 {
     /// <summary>Advanced search by a date or a number index, a saved search run from Main's tree and refined, a version
-    /// note typed in the "Items already there" window, and the workflow grid after a step's action (issue 61).</summary>
+    /// note typed in the "Items already there" window, and the workflow grid after a step's action.</summary>
     [Collection("site")]
     public class PagesAdvancedSearchRefineTests : SitePage
     {

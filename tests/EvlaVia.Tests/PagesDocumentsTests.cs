@@ -7,7 +7,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>EditDocument over HTTP (issue 23): a text document opened in the rich-text editor stand-in, changed and
+    /// <summary>EditDocument over HTTP: a text document opened in the rich-text editor stand-in, changed and
     /// saved through the ribbon's save (callbackMain1 SAVE_RTF), then downloaded and opened again with the new text (the editor
     /// reads it from the check-out list: READFROMFILESTREAM INIT 9 and GET_FILESIZE '3').</summary>
     [Collection("site")]

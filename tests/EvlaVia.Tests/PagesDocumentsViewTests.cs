@@ -6,7 +6,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>A user who is no administrator in the explorer, then the document pages of issue 23 (preview, notes,
+    /// <summary>A user who is no administrator in the explorer, then the document pages (preview, notes,
     /// quick e-mail) over HTTP.</summary>
     [Collection("site")]
     public class PagesDocumentsViewTests : SitePage

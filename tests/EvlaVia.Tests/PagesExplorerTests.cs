@@ -6,7 +6,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>The explorer's jobs as the browser posts them (issue 37): a cabinet's default profile chosen on
+    /// <summary>The explorer's jobs as the browser posts them: a cabinet's default profile chosen on
     /// NewCabinet's Profiles tab, the search box finding a file by an index value, a new version's answer and the
     /// versions' status images.</summary>
     [Collection("site")]

@@ -2,7 +2,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 41: an external user made and edited in Users and groups' window (its New stops at the licence's
+    /// <summary>An external user made and edited in Users and groups' window (its New stops at the licence's
     /// external-user count, as the code has it), and an e-mail sent from a template of a row's menu.</summary>
     [Collection("site")]
     public class PagesExternalUserEmailTemplateTests : SitePage

@@ -7,7 +7,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>The explorer's jobs on documents and folders over HTTP (issue 23): delete to the recycle bin, copy, cut
+    /// <summary>The explorer's jobs on documents and folders over HTTP: delete to the recycle bin, copy, cut
     /// and paste (Main's post-backs as its script sends them), a document's new owner (ChangeOwner.aspx) and a search
     /// saved (SaveSearch.aspx) into Main's saved-search tree.</summary>
     [Collection("site")]
@@ -126,7 +126,7 @@ namespace EvlaVia.Tests
             Assert.Contains("data-key=\"" + ssno + "#", Main("", "SearchTreeSS"));
         }
 
-        // issue 132: a mail file with a lower-case extension is hashed on its message id, so the same message saved
+        // a mail file with a lower-case extension is hashed on its message id, so the same message saved
         // twice with other bytes gives the same hash (the duplicate check compares it)
         [Fact]
         public void TwoCopiesOfAMailWithALowerCaseExtensionGetTheSameHash()

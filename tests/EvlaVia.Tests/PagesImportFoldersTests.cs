@@ -7,7 +7,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>The import and folder pages over HTTP (issue 23): files uploaded into a folder the way the explorer's
+    /// <summary>The import and folder pages over HTTP: files uploaded into a folder the way the explorer's
     /// drag-and-drop does (UploadFile.aspx, FileUpload.ashx), then renamed (Rename.aspx) with its duplicate-name rule; a cabinet created (NewCabinet.aspx) and renamed.</summary>
     [Collection("site")]
     public class PagesImportFoldersTests : SitePage

@@ -4,7 +4,7 @@ namespace EvlaVia.Tests
 {
     /// <summary>Import > Files files a file added after the profile was picked with that profile, the index values and
     /// the description the panel showed; a search result shows its version; Import opens nothing on the Repository node,
-    /// where it is switched off (issue 69).</summary>
+    /// where it is switched off.</summary>
     [Collection("site")]
     public class PagesImportPanelTests : SitePage
     {

@@ -6,7 +6,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>The advanced search by an index value over HTTP (issue 23): a condition set in the profile grid's edit
+    /// <summary>The advanced search by an index value over HTTP: a condition set in the profile grid's edit
     /// form (AdvancedSearch.aspx), the search listed in the explorer's grid (Main.aspx).</summary>
     [Collection("site")]
     public class PagesIndexSearchTests : SitePage

@@ -2,7 +2,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 61 (2-3): a numeric index with a currency mask typed in New folder, an existing index edited and saved.</summary>
+    /// <summary>A numeric index with a currency mask typed in New folder, an existing index edited and saved.</summary>
     [Collection("site")]
     public class PagesIndexValuesTests : SitePage
     {

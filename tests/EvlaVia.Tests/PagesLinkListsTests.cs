@@ -5,7 +5,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 38: Main's link lists (the tree's shared links and signature requests) and their toolbar, which
+    /// <summary>Main's link lists (the tree's shared links and signature requests) and their toolbar, which
     /// acts on the focused row's link (js/MainMenus.js); a file's public link from its grid row.</summary>
     [Collection("site")]
     public class PagesLinkListsTests : SitePage

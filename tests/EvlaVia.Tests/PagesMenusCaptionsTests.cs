@@ -3,7 +3,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 50 (1-7 and the other faults): Main's menus, a folder's profiles, captions, relations, images, a
+    /// <summary>Main's menus, a folder's profiles, captions, relations, images, a
     /// folder deleted from the tree, a new status, a new index.</summary>
     [Collection("site")]
     public class PagesMenusCaptionsTests : SitePage
@@ -88,7 +88,7 @@ namespace EvlaVia.Tests
             string main = Get("Main.aspx");
             Assert.Matches("\"CloseUp\":\"[^\"]*FlagEntry[^\"]*UpdateContextMenu##TOUPDATE", main);
             string entry = Get("FlagEntry.aspx");
-            string icon = System.Text.RegularExpressions.Regex.Match(entry, "<option[^>]*value=\"([^\"]+)\"[^>]*>[^<]*</option>\\s*</select>").Groups[1].Value;   // the list's last icon (issue 41's test takes its first)
+            string icon = System.Text.RegularExpressions.Regex.Match(entry, "<option[^>]*value=\"([^\"]+)\"[^>]*>[^<]*</option>\\s*</select>").Groups[1].Value;   // the list's last icon (PagesMenusTests takes its first)
             Post("FlagEntry.aspx", entry, "__EVENTARGUMENT", "Save", "txtStatusName", "Signed50", "cmbFlag", icon);
             Assert.Contains("data-item-name=\"FLGDV##" + Sql("SELECT FLAGID FROM FLAGMASTER WHERE FLGNAME = 'Signed50'") + "##", Post("Main.aspx", main, "__EVENTARGUMENT", "UpdateContextMenu##TOUPDATE"));
         }

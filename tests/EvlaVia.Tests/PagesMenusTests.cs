@@ -5,7 +5,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 41: a grid row's right click on a document without a profile, Users and groups opened while the
+    /// <summary>A grid row's right click on a document without a profile, Users and groups opened while the
     /// licence server refuses its counts, the new task's send button.</summary>
     [Collection("site")]
     public class PagesMenusTests : SitePage

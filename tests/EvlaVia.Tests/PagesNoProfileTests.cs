@@ -3,7 +3,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 37: a folder made in a cabinet without a default profile, a text index typed on a document of that
+    /// <summary>A folder made in a cabinet without a default profile, a text index typed on a document of that
     /// cabinet in Properties, and a new user's search box (the search options row UPDATEUSER gives a new user).</summary>
     [Collection("site")]
     public class PagesNoProfileTests : SitePage
@@ -54,7 +54,7 @@ namespace EvlaVia.Tests
             if (Sql("SELECT COUNT(*) FROM USERMASTER WHERE USERNAME = 'SEEKER37'").ToString() == "0")
                 Sql("DECLARE @P NVARCHAR(MAX) = (SELECT PASSWARD FROM USERMASTER WHERE USERID = 'UR0001'); DECLARE @U CHAR(6); " +
                     "EXEC UPDATEUSER 1, 0, 'SEEKER37', @P, 'Seeker', 'seeker@example.com', '', '', 'Y', NULL, 1, @U OUTPUT, 0, 1, 0; " +
-                    // with the List right on the file: a search lists only what the user may list (issue 118)
+                    // with the List right on the file: a search lists only what the user may list
                     "INSERT INTO SECURITYTEMPLATE (SECURITYID, USERID, URIGHTS) VALUES ('SE00000371', @U, 'YYYNNNNNNNNN'); UPDATE CONTAINER SET SECURITYID = 'SE00000371' WHERE FILEID = 'FL00000371'");
             var seeker = Session("SEEKER37");
             string main = seeker.GetStringAsync(site.Url + "Main.aspx").Result;

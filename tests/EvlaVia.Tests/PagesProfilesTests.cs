@@ -6,7 +6,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>The profile pages over HTTP (issue 23): a profile and its index values set on a document through
+    /// <summary>The profile pages over HTTP: a profile and its index values set on a document through
     /// PropertyForm.aspx, a folder created with its index values through NewFolder.aspx, a document found by an index
     /// value through ProfileSearch.aspx, files imported with their indexes through ImportFileEx.aspx (one whose name the
     /// folder holds going to unprocessedlist.aspx, whose "New version" makes it the document's next version), and the rules the first two check

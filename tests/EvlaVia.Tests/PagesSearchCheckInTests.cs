@@ -7,7 +7,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>The search and document pages over HTTP (issue 23): the free and the advanced search (Search.aspx,
+    /// <summary>The search and document pages over HTTP: the free and the advanced search (Search.aspx,
     /// AdvancedSearch.aspx) and Main's search box listed in the explorer's grid; a document checked out and back through Main's page methods, checked in as a new version
     /// (ImportNewVersion.aspx) and downloaded, the new content and the kept version (DownloadFile.aspx) listed in
     /// VersionViewer.aspx.</summary>

@@ -7,7 +7,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>The profile, security, flag and relation pages over HTTP (issue 23): a profile made with a new index
+    /// <summary>The profile, security, flag and relation pages over HTTP: a profile made with a new index
     /// (AddProperties.aspx, AddProfile.aspx), a group given rights on a folder (PropertyForm's security tab with
     /// AddSecurity.aspx, checked with the rights procedure the pages read), a flag set on a document (the explorer's
     /// status menu), two documents related (RelationForm.aspx); then the names they refuse twice and the rights they

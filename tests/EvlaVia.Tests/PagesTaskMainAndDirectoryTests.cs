@@ -2,7 +2,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 41 from Main's menus: the last current task filed from TaskMain's toolbar, and the Active Directory
+    /// <summary>From Main's menus: the last current task filed from TaskMain's toolbar, and the Active Directory
     /// listing that Users and groups' Add opens once the Active Directory settings are on.</summary>
     [Collection("site")]
     public class PagesTaskMainAndDirectoryTests : SitePage

@@ -6,7 +6,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>The task pages over HTTP (issue 23): a task given to a member through DocumentTask.aspx, a note added
+    /// <summary>The task pages over HTTP: a task given to a member through DocumentTask.aspx, a note added
     /// through TaskNotes.aspx, the task and its note seen by the member (TaskMain.aspx, DocumentTask.aspx), and the
     /// rules DocumentTask checks before it saves.</summary>
     [Collection("site")]

@@ -5,7 +5,7 @@ using Xunit;
 namespace EvlaVia.Tests
 {
     /// <summary>The Versions window (VersionViewer, GETALL 7) lists a document's current and kept versions, shows a
-    /// version's note (VersionNote) and deletes a kept version (issue 66).</summary>
+    /// version's note (VersionNote) and deletes a kept version.</summary>
     [Collection("site")]
     public class PagesVersionsWindowTests : SitePage
     {

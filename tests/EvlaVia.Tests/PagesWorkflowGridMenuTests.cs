@@ -5,7 +5,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 56 (7-9): a workflow made in the Server Manager offered in a document's row menu, the workflow
+    /// <summary>A workflow made in the Server Manager offered in a document's row menu, the workflow
     /// grid's menu (cancel, take ownership, priority), the search results' icons, a numeric index saved with its format.</summary>
     [Collection("site")]
     public class PagesWorkflowGridMenuTests : SitePage

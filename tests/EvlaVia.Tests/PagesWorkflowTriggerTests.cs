@@ -4,7 +4,7 @@ using Xunit;
 namespace EvlaVia.Tests
 {
     /// <summary>A new document filed (NEWFILE through Import > Files) starts the workflow that its folder and its profile
-    /// trigger once; a new version of it starts none (issue 69).</summary>
+    /// trigger once; a new version of it starts none.</summary>
     [Collection("site")]
     public class PagesWorkflowTriggerTests : SitePage
     {

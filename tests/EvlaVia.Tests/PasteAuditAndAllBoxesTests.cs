@@ -2,7 +2,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 127: a move or a copy pasted in the explorer reaches the audit trail as the item's audit decides; the
+    /// <summary>A move or a copy pasted in the explorer reaches the audit trail as the item's audit decides; the
     /// Audit and Alerts "All" boxes of New cabinet and Properties tick every event box of their tab.</summary>
     [Collection("site")]
     public class PasteAuditAndAllBoxesTests : SitePage

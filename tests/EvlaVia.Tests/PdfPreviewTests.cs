@@ -3,7 +3,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 112, 1: a PDF's preview. pdfblob sends the PDF as an attachment, which a frame set to its address
+    /// <summary>A PDF's preview. pdfblob sends the PDF as an attachment, which a frame set to its address
     /// downloads; ViewPdf's showFile frames the browser's copy (a blob typed application/pdf). A check of the page's
     /// served script, as the browser is not run here.</summary>
     [Collection("site")]

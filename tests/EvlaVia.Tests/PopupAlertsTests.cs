@@ -7,7 +7,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 102, alerts: what the explorer's script asks Main for on load and on its timer (GetTaskIndicators),
+    /// <summary>Alerts: what the explorer's script asks Main for on load and on its timer (GetTaskIndicators),
     /// a note, a forwarded task and a workflow step for another user, each shown once in PopupAlert.</summary>
     [Collection("site")]
     public class PopupAlertsTests : SitePage

@@ -5,7 +5,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 98 (last paragraph): the Close, Cancel and OK of the other pop-up pages close the window Main opens
+    /// <summary>The Close, Cancel and OK of the other pop-up pages close the window Main opens
     /// them in (GeneralWindow: HideGeneralWindow; the workflow row menu's GeneralWindowNoRefresh), not only a window
     /// opened by window.open.</summary>
     [Collection("site")]

@@ -2,7 +2,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 80: Profile search finds files by a word of their description, posted as a browser posts the page
+    /// <summary>Profile search finds files by a word of their description, posted as a browser posts the page
     /// (its Doc. Status list, a template control of the content grid, with its blank entry "-1").</summary>
     [Collection("site")]
     public class ProfileSearchTests : SitePage

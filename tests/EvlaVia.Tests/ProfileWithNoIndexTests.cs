@@ -2,7 +2,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 108, item 3: a profile saved with no index (AddProfile sends its index lists as "♠"); the saved page
+    /// <summary>A profile saved with no index (AddProfile sends its index lists as "♠"); the saved page
     /// closes its window (Win_Close_Refresh(); the markup only defines it).</summary>
     [Collection("site")]
     public class ProfileWithNoIndexTests : SitePage

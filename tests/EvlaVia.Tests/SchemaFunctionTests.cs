@@ -4,7 +4,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>The schema's functions that the web client's pages call (issue 75): DBO.SPLIT and DBO.GETKEYTAG in a task's
+    /// <summary>The schema's functions that the web client's pages call: DBO.SPLIT and DBO.GETKEYTAG in a task's
     /// alert mail (DocumentTask.aspx), DBO.GETSUBFILEFOLDERDATA in a signed folder's download (SignRequest/Success.aspx).</summary>
     [Collection("site")]
     public class SchemaFunctionTests : SitePage

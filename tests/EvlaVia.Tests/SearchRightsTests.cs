@@ -4,7 +4,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 118, 3: a search lists only what the explorer would list for the user: a user without the List
+    /// <summary>A search lists only what the explorer would list for the user: a user without the List
     /// right on a cabinet finds none of its files; a user whose group holds it, and the owner of a file that only
     /// Administrators may list, still find them (the search box and the search page).</summary>
     [Collection("site")]

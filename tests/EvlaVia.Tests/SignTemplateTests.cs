@@ -5,7 +5,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 105 item 4: a signature request's Save as template opens frmSignNameTemplate, which checks the name
+    /// <summary>A signature request's Save as template opens frmSignNameTemplate, which checks the name
     /// (CheckDuplicateTemplateName) and posts SAVEASTEMPLATE|name|visibility as the request's code reads it: the template
     /// is listed and loads again, and a second one of the same name is refused.</summary>
     [Collection("site")]

@@ -5,7 +5,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 105 item 3: a status that applies "these users and groups" (Everyone: List, Read), set on a
+    /// <summary>A status that applies "these users and groups" (Everyone: List, Read), set on a
     /// document from the explorer's status menu, gives the document its security template.</summary>
     [Collection("site")]
     public class StatusAssignTests : SitePage

@@ -4,7 +4,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 105 item 3: New status's Configure opens ConfigWorkflowSecurity in the status's window; a group added
+    /// <summary>New status's Configure opens ConfigWorkflowSecurity in the status's window; a group added
     /// there (AddSecurity's Update_GvSecurity) is in the session's list that Save stores, and the status shows it again.</summary>
     [Collection("site")]
     public class StatusSecurityTests : SitePage

@@ -3,7 +3,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 101, item 2: a step's Reference documents Add opens the document picker, and the documents it
+    /// <summary>A step's Reference documents Add opens the document picker, and the documents it
     /// posts are stored with the step when the workflow is saved.</summary>
     [Collection("site")]
     public class StepReferenceDocumentsTests : SitePage

@@ -7,7 +7,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 102, reminders: the personal tasks due this minute that the explorer's script asks Main for on its
+    /// <summary>Reminders: the personal tasks due this minute that the explorer's script asks Main for on its
     /// timer (ShowPersonalTaskReminder), each opened in Task_Reminder: "Remind me in 5 minutes" moves it on (the other
     /// reminders of the minute are still given), "Mark done" sets the task done; a task with no reminder gives none.</summary>
     [Collection("site")]

@@ -5,7 +5,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 108 item 4: a task's multi-line box posts back the text it shows, so a task opened and saved
+    /// <summary>A task's multi-line box posts back the text it shows, so a task opened and saved
     /// as it stands raises no "title changed" alert, and a real change still does.</summary>
     [Collection("site")]
     public class TaskTextTests : SitePage

@@ -4,7 +4,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 85: a transition's Set indexes, picked in its picker (WFSelectIndex), is saved with the transition
+    /// <summary>A transition's Set indexes, picked in its picker (WFSelectIndex), is saved with the transition
     /// in the Server Manager's form and shown again when the transition is reopened.</summary>
     [Collection("site")]
     public class TransitionIndexPickerTests : SitePage

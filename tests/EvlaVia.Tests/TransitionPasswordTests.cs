@@ -3,7 +3,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 105 item 1: a transition that asks the password, or signs, opens WFPwdMsg from the step's OK
+    /// <summary>A transition that asks the password, or signs, opens WFPwdMsg from the step's OK
     /// (MODE=USER or SIGN); a wrong password is refused, the right one answers closePasswordForm, whose commit takes the
     /// transition (with SIGN: the PDF gets a version checked in by the signing, and the signature is logged).</summary>
     [Collection("site")]

@@ -6,7 +6,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 109, 4: the viewer's buttons. Preview as PDF: Main's OpenPDFFile answers a PDF's address, nothing
+    /// <summary>The viewer's buttons. Preview as PDF: Main's OpenPDFFile answers a PDF's address, nothing
     /// for a text document, which pdfblobconverted sends as a PDF; Download gives the document's bytes; Close hides the
     /// viewer.</summary>
     [Collection("site")]

@@ -5,7 +5,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 98 (1-3): the audit trail's Close, a task's Cancel and the workflow list's Close close their
+    /// <summary>The audit trail's Close, a task's Cancel and the workflow list's Close close their
     /// window in Main (its HideGeneralWindow / HideProcessWindow); the task's Cancel leaves the task as it was.</summary>
     [Collection("site")]
     public class WindowCloseTests : SitePage

@@ -6,7 +6,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 90: a document attached when taking a workflow step is stored with the action; the workflow
+    /// <summary>A document attached when taking a workflow step is stored with the action; the workflow
     /// history names who started the workflow and how.</summary>
     [Collection("site")]
     public class WorkflowActionHistoryTests : SitePage

@@ -6,7 +6,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 109, 3: the workflow list's Delete asks Main's CheckWFreference first: a workflow with a running
+    /// <summary>The workflow list's Delete asks Main's CheckWFreference first: a workflow with a running
     /// instance gets SW29 (refused), one without SW26 (the confirm), after which WFList's callback deletes it.</summary>
     [Collection("site")]
     public class WorkflowDeleteTests : SitePage

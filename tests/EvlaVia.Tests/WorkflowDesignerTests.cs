@@ -6,7 +6,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 101, item 1: the graphical designer's calls (Workflow_Designer's page methods, as its page's host
+    /// <summary>The graphical designer's calls (Workflow_Designer's page methods, as its page's host
     /// object makes them for the drawing), the positions handed over on Save, and the save in its workflow window.</summary>
     [Collection("site")]
     public class WorkflowDesignerTests : SitePage

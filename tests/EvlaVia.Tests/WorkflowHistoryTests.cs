@@ -4,7 +4,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 93 item 4: a step's attachment is opened from the workflow history, its icons stay icons after the
+    /// <summary>A step's attachment is opened from the workflow history, its icons stay icons after the
     /// post-back that lists the attachment; the task window's start row names the starter and shows its icon.</summary>
     [Collection("site")]
     public class WorkflowHistoryTests : SitePage

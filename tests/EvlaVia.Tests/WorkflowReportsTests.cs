@@ -3,7 +3,7 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>Issue 104, 1: the workflow reports open from the explorer (the managers' under the toolbar's Reports, the
+    /// <summary>The workflow reports open from the explorer (the managers' under the toolbar's Reports, the
     /// participants' in mnuReport); a report lists its periods, workflows and steps, counts two workflows run, and its
     /// Export downloads a PDF.</summary>
     [Collection("site")]
