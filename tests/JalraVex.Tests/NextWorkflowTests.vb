@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Imports JalraVex.MelranexWorkflow
 
-' Issue 93 item 2: a transition that completes its workflow starts the next workflow (STARTNEXTWF) on the instance's documents.
+' A transition that completes its workflow starts the next workflow (STARTNEXTWF) on the instance's documents.
 <Collection("db")>
 Public Class NextWorkflowTests
     Public Sub New(fx As SqlServerFixture)

@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Imports JalraVex.MelranexWorkflow
 
-' Issue 86: taking a transition carries out its document actions on each document of the instance.
+' Taking a transition carries out its document actions on each document of the instance.
 <Collection("db")>
 Public Class TransitionActionsTests
     Public Sub New(fx As SqlServerFixture)
