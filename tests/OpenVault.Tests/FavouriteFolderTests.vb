@@ -1,7 +1,7 @@
 Imports DevExpress.XtraNavBar
 Imports OpenVault
 
-' Issue 75: function ABSOLUTESECURTYOWNERID, through the repository dialog's Favorites.
+' Function ABSOLUTESECURTYOWNERID, through the repository dialog's Favorites.
 <Collection("db")>
 Public Class FavouriteFolderTests
     Public Sub New(fx As SqlServerFixture)
