@@ -1,6 +1,6 @@
 Imports PP = ProfileProperty.ProfileProperty
 
-' Issue 140: a live profile (Address: Country, then Capital filled in from Country through its lookup query).
+' A live profile (Address: Country, then Capital filled in from Country through its lookup query).
 <Collection("db")>
 Public Class DependentIndexTests
     Public Sub New(fx As SqlServerFixture)

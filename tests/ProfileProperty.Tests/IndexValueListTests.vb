@@ -1,6 +1,6 @@
 Imports PP = ProfileProperty.ProfileProperty
 
-' Issue 140: the index grid's list of an external index, and the dialog that adds a value to a static list.
+' The index grid's list of an external index, and the dialog that adds a value to a static list.
 <Collection("db")>
 Public Class IndexValueListTests
     Public Sub New(fx As SqlServerFixture)

@@ -1,6 +1,6 @@
 Imports PP = ProfileProperty.ProfileProperty
 
-' Issue 140: the index ids and values the import (009) and the scanning station (013) file a document with, on a
+' The index ids and values the import (009) and the scanning station (013) file a document with, on a
 ' live profile whose index Client is filled from the index Client no.
 <Collection("db")>
 Public Class LiveProfileTests

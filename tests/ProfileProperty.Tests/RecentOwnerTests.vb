@@ -1,6 +1,6 @@
 Imports PP = ProfileProperty.ProfileProperty
 
-' Issue 75: function WF_GETUSERNAMELIST, through the recent index values the import keeps (SaveToRecentList) and the
+' Function WF_GETUSERNAMELIST, through the recent index values the import keeps (SaveToRecentList) and the
 ' list the panel's star button shows.
 <Collection("db")>
 Public Class RecentOwnerTests
