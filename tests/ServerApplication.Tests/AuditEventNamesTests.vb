@@ -1,7 +1,7 @@
 Imports DevExpress.XtraGrid.Views.Grid
 Imports Server_Application
 
-' Issue 88: the audit trail's results window names each event as the tab's Events list does, under readable captions.
+' The audit trail's results window names each event as the tab's Events list does, under readable captions.
 <Collection("db")>
 Public Class AuditEventNamesTests
     Public Sub New(fx As SqlServerFixture)

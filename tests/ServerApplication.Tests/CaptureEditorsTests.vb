@@ -1,7 +1,7 @@
 Imports DevExpress.XtraEditors
 Imports Server_Application
 
-' Issue 74: a capture rule's Profile list opened by its button right after a folder was picked with "...", and the
+' A capture rule's Profile list opened by its button right after a folder was picked with "...", and the
 ' watch folder wizard's index picker with its check boxes.
 <Collection("db")>
 Public Class CaptureEditorsTests

@@ -1,7 +1,7 @@
 Imports DevExpress.XtraEditors
 Imports Server_Application
 
-' Issue 136: e-mail capture jobs and their rules as the E-mail Capture tab adds and edits them.
+' E-mail capture jobs and their rules as the E-mail Capture tab adds and edits them.
 <Collection("db")>
 Public Class EmailCaptureTests
     Public Sub New(fx As SqlServerFixture)

@@ -1,7 +1,7 @@
 Imports DevExpress.XtraEditors
 Imports Server_Application
 
-' Issue 79: the e-mail capture wizards move by Next and Previous only.
+' The e-mail capture wizards move by Next and Previous only.
 <Collection("db")>
 Public Class EmailCaptureWizardTests
     Public Sub New(fx As SqlServerFixture)

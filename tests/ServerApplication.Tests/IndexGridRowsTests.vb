@@ -2,7 +2,7 @@ Imports DevExpress.XtraEditors
 Imports DevExpress.XtraGrid.Views.Grid
 Imports Server_Application
 
-' Issue 74, more of the grid: the watch folder wizard's index rows as values are typed into them, and rows picked with
+' The watch folder wizard's index rows as values are typed into them, and rows picked with
 ' Ctrl and Shift in the profile dialog, as the Server Manager opens them.
 <Collection("db")>
 Public Class IndexGridRowsTests

@@ -1,7 +1,7 @@
 Imports DevExpress.XtraGrid.Views.Grid
 Imports Server_Application
 
-' Issue 74: the grids of the profile dialog and of the Workflow tab as the Server Manager opens them. The product's exception
+' The grids of the profile dialog and of the Workflow tab as the Server Manager opens them. The product's exception
 ' boxes are shown (show_error, as it ships) for the job tried.
 <Collection("db")>
 Public Class ProfileWorkflowGridsTests

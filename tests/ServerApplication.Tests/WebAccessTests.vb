@@ -1,7 +1,7 @@
 Imports DevExpress.XtraEditors
 Imports Server_Application
 
-' Issue 89, item 2: the user dialog gives a user web access (USERMASTER.ALLOWWEBACCESS, which the web's login asks for).
+' The user dialog gives a user web access (USERMASTER.ALLOWWEBACCESS, which the web's login asks for).
 <Collection("db")>
 Public Class WebAccessTests
     Public Sub New(fx As SqlServerFixture)
