@@ -1,6 +1,6 @@
 Imports SylaLin
 
-' Issue 136: a file the user has checked out, deleted at the scanning station, leaves no copy in the user's scan directory.
+' A file the user has checked out, deleted at the scanning station, leaves no copy in the user's scan directory.
 <Collection("db")>
 Public Class CheckedOutDeleteTests
     ' The file Main\Invoices\memo.pdf checked out by the user, its copy in the user's scan directory; deleted: it is in

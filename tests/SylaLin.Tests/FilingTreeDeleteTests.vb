@@ -1,6 +1,6 @@
 Imports SylaLin
 
-' Issue 75: function HASCHILD, through the scanning station's filing-location tree (its Delete).
+' Function HASCHILD, through the scanning station's filing-location tree (its Delete).
 <Collection("db")>
 Public Class FilingTreeDeleteTests
     ' The folder Main\Invoices\Old letters: a right click's Delete; the confirmation names it, Yes; no other box, the tree

@@ -1,6 +1,6 @@
 Imports SylaLin
 
-' Issue 75: function HASCHILD, through the scanning station's filing-location tree.
+' Function HASCHILD, through the scanning station's filing-location tree.
 <Collection("db")>
 Public Class FilingTreeNewFolderTests
     ' The folder Main\Invoices, not opened yet: a right click's New folder, "Receipts", OK; the tree shows it at once under

@@ -1,6 +1,6 @@
 Imports SylaLin
 
-' Issue 79: Rename in the scanning station's filing-location tree (the tree list's in-place editor).
+' Rename in the scanning station's filing-location tree (the tree list's in-place editor).
 <Collection("db")>
 Public Class FilingTreeRenameTests
     ' The folder Main\Invoices\Drafts: a right click's Rename opens the editor on its name; "Final drafts" typed and Enter:

@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports SylaLin
 
-' Issue 97, item 1: a folder picked in the scanning station's Folder search, at any depth.
+' A folder picked in the scanning station's Folder search, at any depth.
 <Collection("db")>
 Public Class FolderSearchDepthTests
     ' Cabinet Archive 1050 with Invoices 1050, Letters 1050 and, in it, Old 1050. Letters 1050 searched and its result

@@ -1,6 +1,6 @@
 Imports SylaLin
 
-' Issue 83: the scanning station's Folder search (the box above the filing tree, its results in the tree's place).
+' The scanning station's Folder search (the box above the filing tree, its results in the tree's place).
 <Collection("db")>
 Public Class FolderSearchTests
     ' "ceipts 8" typed into Folder search, its Search button: the results list Receipts 83 with the path it is in, in

@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports SylaLin
 
-' Issue 94, item 3: the scanning station's Folder search box after a pick and after Clear.
+' The scanning station's Folder search box after a pick and after Clear.
 <Collection("db")>
 Public Class FolderSearchTextTests
     ' "ceipts 100" searched, Enter on the result (the pick); a click in the box, the name typed and searched again; then

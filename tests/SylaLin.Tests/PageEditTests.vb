@@ -1,6 +1,6 @@
 Imports SylaLin
 
-''' <summary>The scanner window's page edits and rescans on one scanned document (issue 136).</summary>
+''' <summary>The scanner window's page edits and rescans on one scanned document.</summary>
 <Collection("db")>
 Public Class PageEditTests
     Private Shared ReadOnly nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance

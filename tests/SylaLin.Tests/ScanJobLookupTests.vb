@@ -1,6 +1,6 @@
 Imports SylaLin
 
-' Issue 136: jobs chosen one after another in the scan-job dialog's job list show their own settings.
+' Jobs chosen one after another in the scan-job dialog's job list show their own settings.
 <Collection("db")>
 Public Class ScanJobLookupTests
     Private Shared ReadOnly nf As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
