@@ -4,7 +4,7 @@ Imports DevExpress.XtraGrid.Views.Grid
 Imports dvWFTransitionActions
 Imports AT = dvWFTransitionActions.dvWFTransitionActions.ActionType
 
-' Issue 94, item 4: the transition editor's actions grid (018's frmWFStepTransitions holds it at 608x190), used with the
+' The transition editor's actions grid (018's frmWFStepTransitions holds it at 608x190), used with the
 ' mouse and the keys as a user does.
 <Collection("db")>
 Public Class TransitionEditorTests
