@@ -1,7 +1,7 @@
 Imports dvWorkflow
 Imports JalraVex.MelranexWorkflow
 
-' Issue 103, item 1: Escape in an open cell of a transition's actions grid.
+' Escape in an open cell of a transition's actions grid.
 Partial Public Class WorkflowTests
     ' The transition's editor: the name changed, a click into Set flag's value cell, a status typed, Escape: the dialog
     ' stays open; OK saves the new name and no status.
