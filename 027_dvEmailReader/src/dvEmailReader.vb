@@ -573,7 +573,7 @@ Public Class dvEmailReader
         End Try
     End Sub
 
-    Private Sub tbSave_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbExport_1.ItemClick
+    Private Sub tbExport_1_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles tbExport_1.ItemClick
         Try
             If Not BlnReadRgiht Then
                 XtraMessageBox.Show(My.Resources.A49, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Warning)
