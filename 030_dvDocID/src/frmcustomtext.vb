@@ -74,7 +74,7 @@ Public Class frmcustomtext
 
     End Sub
 #End Region
-    Private Sub TextEdit1_EditValueChanging(sender As Object, e As DevExpress.XtraEditors.Controls.ChangingEventArgs) Handles txtNum.EditValueChanging
+    Private Sub txtNum_EditValueChanging(sender As Object, e As DevExpress.XtraEditors.Controls.ChangingEventArgs) Handles txtNum.EditValueChanging
 
         ' Rejects any edit that Integer.TryParse refuses, so letters or numbers past Integer range
         ' never reach the box; a value that parses is also left in counterval.
