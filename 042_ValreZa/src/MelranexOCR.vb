@@ -1625,7 +1625,7 @@ Protected Overrides Sub OnStart(ByVal args() As String)
                 Dim arrSqlDbType As ArrayList = New ArrayList()
                 Dim arrLength As ArrayList = New ArrayList()
                 Dim strQuery As String
-                strQuery = "UPDATE CONTAINER SET OCR_FLAG=" & CInt(OCR.OCRed) & ",FILESIZE=" & CType(Me.fleSize.ToString(), String) & ",DOCUMENT=@1,FILENAME= DBO.FILEMAXNAME(@2,@3,'1'),DOCUMENTEXTENSION='Pdf'  WHERE FILEID =@4"
+                strQuery = "UPDATE CONTAINER SET OCR_FLAG=" & CInt(OCR.OCRed) & ",FILESIZE=" & Me.fleSize.ToString() & ",DOCUMENT=@1,FILENAME= DBO.FILEMAXNAME(@2,@3,'1'),DOCUMENTEXTENSION='Pdf'  WHERE FILEID =@4"
                 arrParams.Add("1")
                 arrvalue.Add(bitFile)
                 arrSqlDbType.Add(SqlDbType.VarBinary)
@@ -1971,9 +1971,9 @@ Protected Overrides Sub OnStart(ByVal args() As String)
                 Dim arrLength As ArrayList = New ArrayList()
                 Dim strQuery As String
                 If (blnScan = False) Then
-                    strQuery = "UPDATE CONTAINER SET OCR_FLAG=" & CInt(OCR.OCRed) & ",VERSIONOWNER='UR0000', VERSIONNOTE='" & strVernote & "',FILESIZE=" & CType(Me.fleSize.ToString(), String) & ",DOCUMENT=@1 WHERE FILEID =@2"
+                    strQuery = "UPDATE CONTAINER SET OCR_FLAG=" & CInt(OCR.OCRed) & ",VERSIONOWNER='UR0000', VERSIONNOTE='" & strVernote & "',FILESIZE=" & Me.fleSize.ToString() & ",DOCUMENT=@1 WHERE FILEID =@2"
                 Else
-                    strQuery = "UPDATE CONTAINER SET OCR_FLAG=" & CInt(OCR.OCRed) & ",VERSIONOWNER='UR0000', FILESIZE=" & CType(Me.fleSize.ToString(), String) & ",DOCUMENT=@1 WHERE FILEID =@2"
+                    strQuery = "UPDATE CONTAINER SET OCR_FLAG=" & CInt(OCR.OCRed) & ",VERSIONOWNER='UR0000', FILESIZE=" & Me.fleSize.ToString() & ",DOCUMENT=@1 WHERE FILEID =@2"
                 End If
                 arrParams.Add("1")
                 arrvalue.Add(bitFile)
