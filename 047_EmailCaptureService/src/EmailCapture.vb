@@ -478,11 +478,11 @@ Public Class EmailCapture
                                             search_criteria_all_email = "ALL "
                                             search_criteria_all_email = IIf(String.IsNullOrEmpty(GetSearchTextFromRules), search_criteria_all_email, "ALL " & GetSearchTextFromRules())
                                         Else
-                                            Dim Cl_En As CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
+                                            Dim prevCulture As CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
                                             Dim Cl_shortEN As New CultureInfo("en-US")
                                             System.Threading.Thread.CurrentThread.CurrentCulture = Cl_shortEN
                                             Dim dtlastfetchon As String = Format(CDate(Me.LastFetchOn.Value), "dd-MMM-yyyy")
-                                            System.Threading.Thread.CurrentThread.CurrentCulture = Cl_En
+                                            System.Threading.Thread.CurrentThread.CurrentCulture = prevCulture
                                             search_criteria_all_email = "NOT BEFORE " & dtlastfetchon
                                             search_criteria_all_email = IIf(String.IsNullOrEmpty(GetSearchTextFromRules), search_criteria_all_email, "ALL " & search_criteria_all_email & " " & GetSearchTextFromRules())
                                         End If
@@ -491,11 +491,11 @@ Public Class EmailCapture
                                             search_criteria_all_email = "ALL"
                                             search_criteria_all_email = IIf(String.IsNullOrEmpty(GetSearchTextFromRules), search_criteria_all_email, GetSearchTextFromRules())
                                         Else
-                                            Dim Cl_En As CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
+                                            Dim prevCulture As CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
                                             Dim Cl_shortEN As New CultureInfo("en-US")
                                             System.Threading.Thread.CurrentThread.CurrentCulture = Cl_shortEN
                                             Dim dtlastfetchon As String = Format(CDate(Me.LastFetchOn.Value), "dd-MMM-yyyy")
-                                            System.Threading.Thread.CurrentThread.CurrentCulture = Cl_En
+                                            System.Threading.Thread.CurrentThread.CurrentCulture = prevCulture
                                             search_criteria_all_email = "NOT BEFORE " & dtlastfetchon
 
                                             search_criteria_all_email = IIf(String.IsNullOrEmpty(GetSearchTextFromRules), search_criteria_all_email, "ALL " & GetSearchTextFromRules() & " " & search_criteria_all_email)
@@ -505,11 +505,11 @@ Public Class EmailCapture
                                     If Me.LastFetchOn Is Nothing Then
                                         search_criteria_all_email = "ALL"
                                     Else
-                                        Dim Cl_En As CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
+                                        Dim prevCulture As CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
                                         Dim Cl_shortEN As New CultureInfo("en-US")
                                         System.Threading.Thread.CurrentThread.CurrentCulture = Cl_shortEN
                                         Dim dtlastfetchon As String = Format(CDate(Me.LastFetchOn.Value), "dd-MMM-yyyy")
-                                        System.Threading.Thread.CurrentThread.CurrentCulture = Cl_En
+                                        System.Threading.Thread.CurrentThread.CurrentCulture = prevCulture
                                         search_criteria_all_email = "NOT BEFORE " & dtlastfetchon
                                     End If
                                 End If
