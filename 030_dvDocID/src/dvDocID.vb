@@ -249,20 +249,20 @@ Public Class dvDocID
     Public Function getDociID_string_ForUser() As Object
         ' Descriptions are joined in token order without a separator. Returns "" when there are no
         ' tokens.
-        Dim ssring As String = ""
+        Dim strDescriptions As String = ""
         Dim tok As TokenEditToken
         For Each tok In tkdvdocid.GetTokenList
-            If ssring = "" Then
+            If strDescriptions = "" Then
 
-                ssring = tok.Description
+                strDescriptions = tok.Description
 
             Else
 
-                ssring = ssring + tok.Description
+                strDescriptions = strDescriptions + tok.Description
 
             End If
         Next
-        Return ssring
+        Return strDescriptions
     End Function
     ''' <summary>
     ''' get docid format string from the token rows
