@@ -860,7 +860,7 @@ Partial Public NotInheritable Class ThisAddIn
         End Try
     End Function
     Public Function SaveDocAsPDF() As Boolean
-        Dim varDummy As Object = ""
+        Dim varWorkbookPath As Object = ""
         Dim sNonExcelFileSave As String = String.Empty
         Try
             If Not check_DV_Before(True) Then Return False
@@ -875,16 +875,16 @@ Partial Public NotInheritable Class ThisAddIn
             ' An unsaved workbook is saved into the staging folder first so the PDF gets a file
             ' name.
             If (Application.ActiveWorkbook.Path = "") Then
-                If (varDummy = "") Then
-                    varDummy = strDocPath & "Melranex\Addins\Src\" & Application.ActiveWorkbook.Name
+                If (varWorkbookPath = "") Then
+                    varWorkbookPath = strDocPath & "Melranex\Addins\Src\" & Application.ActiveWorkbook.Name
 
                     ' Save the SaveasFile in Temp Directory
-                    Application.ActiveWorkbook.SaveAs(varDummy)
+                    Application.ActiveWorkbook.SaveAs(varWorkbookPath)
                 End If
             Else
                 strPrevFilePath = ArrCheckOutDocument(Application.ActiveWorkbook.FullName)
                 strFilePath = Application.ActiveWorkbook.FullName
-                varDummy = Application.ActiveWorkbook.FullName
+                varWorkbookPath = Application.ActiveWorkbook.FullName
             End If
             Dim fileFormat As Object
             fileFormat = System.Reflection.Missing.Value
