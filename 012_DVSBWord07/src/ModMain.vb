@@ -382,34 +382,34 @@ Module ModMain
                 Return True
             End If
 
-            Dim ir As Integer
-            ' Copies the enum value to an Integer unchanged. A value outside 1 to 12 leaves ir at
+            Dim intRight As Integer
+            ' Copies the enum value to an Integer unchanged. A value outside 1 to 12 leaves intRight at
             ' 0, and 0 is sent as RIGHTID.
             Select Case FR
                 Case RIGHT.LIST
-                    ir = RIGHT.LIST
+                    intRight = RIGHT.LIST
                 Case RIGHT.PREVIEW
-                    ir = RIGHT.PREVIEW
+                    intRight = RIGHT.PREVIEW
                 Case RIGHT.READ
-                    ir = RIGHT.READ
+                    intRight = RIGHT.READ
                 Case RIGHT.NEWFILE
-                    ir = RIGHT.NEWFILE
+                    intRight = RIGHT.NEWFILE
                 Case RIGHT.CREATEVERSION
-                    ir = RIGHT.CREATEVERSION
+                    intRight = RIGHT.CREATEVERSION
                 Case RIGHT.UNDOCHECKOUT
-                    ir = RIGHT.UNDOCHECKOUT
+                    intRight = RIGHT.UNDOCHECKOUT
                 Case RIGHT.OVERWRITEANDDELETE
-                    ir = RIGHT.OVERWRITEANDDELETE
+                    intRight = RIGHT.OVERWRITEANDDELETE
                 Case RIGHT.CHANGESECURITY
-                    ir = RIGHT.CHANGESECURITY
+                    intRight = RIGHT.CHANGESECURITY
                 Case RIGHT.CHANGEOWNER
-                    ir = RIGHT.CHANGEOWNER
+                    intRight = RIGHT.CHANGEOWNER
                 Case RIGHT.NEWFOLDER
-                    ir = RIGHT.NEWFOLDER
+                    intRight = RIGHT.NEWFOLDER
                 Case RIGHT.EXPORT
-                    ir = RIGHT.EXPORT
+                    intRight = RIGHT.EXPORT
                 Case RIGHT.SETAVAILABLEPROFILE
-                    ir = RIGHT.SETAVAILABLEPROFILE
+                    intRight = RIGHT.SETAVAILABLEPROFILE
             End Select
             ' arrParam and arrValue are shared module fields and are replaced on every call. Names
             ' and values are paired by position, so each name and its value must be added in the
@@ -430,7 +430,7 @@ Module ModMain
             arrValue.Add(DBNull.Value)
 
             arrParam.Add("RIGHTID")
-            arrValue.Add(ir)
+            arrValue.Add(intRight)
 
             ' Any non-zero result from the procedure means the right is granted. Zero means it is
             ' not.
