@@ -1992,7 +1992,7 @@ Protected Overrides Sub OnStart(ByVal args() As String)
                 arrLength.Clear()
 
             Else
-                objDB.cmdExecuteNonQuery(String.Format("UPDATE CONTAINER SET OCR_FLAG={0} WHERE FILEID ='{1}'", Convert.ToInt16(6), strFileID))
+                objDB.cmdExecuteNonQuery(String.Format("UPDATE CONTAINER SET OCR_FLAG={0} WHERE FILEID ='{1}'", CInt(OCR.Failure), strFileID))
             End If
         Catch ex As Exception
             WriteLogOCR(ex.ToString())
