@@ -57,7 +57,7 @@ Public Class WF_Email
     ''' <summary>
     ''' Thumbnail size matches CONSTWIDTH and CONSTHEIGHT below.
     ''' </summary>
-    Public WT As Single = 180, HT As Single = 250
+    Public WT As Single = CONSTWIDTH, HT As Single = CONSTHEIGHT
     Dim oGdPictureImaging As New GdPictureImaging()
     Dim m_main_Img As Integer
     Dim ThumbnailID As Integer
