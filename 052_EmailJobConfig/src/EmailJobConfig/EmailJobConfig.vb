@@ -919,19 +919,19 @@ Public Class EmailJobConfig
             Dim UniqueCC As New ArrayList
             Dim mon As Boolean = False
 
-            Dim s1() As String
-            Dim s2() As String
-            Dim s3() As String
+            Dim arrTo() As String
+            Dim arrCc() As String
+            Dim arrBcc() As String
 
-            s1 = FinalTo.Split(CChar(","))
-            s2 = FinalCc.Split(CChar(","))
-            s3 = FinalbCc.Split(CChar(","))
+            arrTo = FinalTo.Split(CChar(","))
+            arrCc = FinalCc.Split(CChar(","))
+            arrBcc = FinalbCc.Split(CChar(","))
             ' A Cc address equal to a To address, ignoring case, is dropped. Example: To "a@x,b@x"
             ' and Cc "B@x,c@x" give Cc "c@x". Entries are compared exactly as split, with no
             ' trimming.
-            For i As Integer = 0 To s2.Length - 1
-                For j As Integer = 0 To s1.Length - 1
-                    If s2(i).ToString.ToUpperInvariant = s1(j).ToString.ToUpperInvariant Then
+            For i As Integer = 0 To arrCc.Length - 1
+                For j As Integer = 0 To arrTo.Length - 1
+                    If arrCc(i).ToString.ToUpperInvariant = arrTo(j).ToString.ToUpperInvariant Then
                         mon = True
                         Exit For
                     Else
@@ -941,17 +941,17 @@ Public Class EmailJobConfig
 
                 If mon = False Then
 
-                    UniqueCC.Add(s2(i))
+                    UniqueCC.Add(arrCc(i))
                 End If
             Next
 
             Dim uniqueBcc As New ArrayList
 
-            For i As Integer = 0 To s3.Length - 1
+            For i As Integer = 0 To arrBcc.Length - 1
 
                 For j As Integer = 0 To UniqueCC.Count - 1
-                    For k As Integer = 0 To s1.Length - 1
-                        If s3(i).ToString.ToUpperInvariant = s1(k).ToString.ToUpperInvariant Or s3(i).ToString.ToUpperInvariant = s2(j).ToString.ToUpperInvariant Then
+                    For k As Integer = 0 To arrTo.Length - 1
+                        If arrBcc(i).ToString.ToUpperInvariant = arrTo(k).ToString.ToUpperInvariant Or arrBcc(i).ToString.ToUpperInvariant = arrCc(j).ToString.ToUpperInvariant Then
                             mon = True
                             Exit For
                         Else
@@ -960,7 +960,7 @@ Public Class EmailJobConfig
                     Next
                     If mon = False Then
 
-                        uniqueBcc.Add(s3(i))
+                        uniqueBcc.Add(arrBcc(i))
                     End If
                 Next
             Next
