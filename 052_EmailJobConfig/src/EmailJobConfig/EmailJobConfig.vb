@@ -917,7 +917,7 @@ Public Class EmailJobConfig
 
 
             Dim UniqueCC As New ArrayList
-            Dim mon As Boolean = False
+            Dim blnMatched As Boolean = False
 
             Dim arrTo() As String
             Dim arrCc() As String
@@ -932,14 +932,14 @@ Public Class EmailJobConfig
             For i As Integer = 0 To arrCc.Length - 1
                 For j As Integer = 0 To arrTo.Length - 1
                     If arrCc(i).ToString.ToUpperInvariant = arrTo(j).ToString.ToUpperInvariant Then
-                        mon = True
+                        blnMatched = True
                         Exit For
                     Else
-                        mon = False
+                        blnMatched = False
                     End If
                 Next
 
-                If mon = False Then
+                If blnMatched = False Then
 
                     UniqueCC.Add(arrCc(i))
                 End If
@@ -952,13 +952,13 @@ Public Class EmailJobConfig
                 For j As Integer = 0 To UniqueCC.Count - 1
                     For k As Integer = 0 To arrTo.Length - 1
                         If arrBcc(i).ToString.ToUpperInvariant = arrTo(k).ToString.ToUpperInvariant Or arrBcc(i).ToString.ToUpperInvariant = arrCc(j).ToString.ToUpperInvariant Then
-                            mon = True
+                            blnMatched = True
                             Exit For
                         Else
-                            mon = False
+                            blnMatched = False
                         End If
                     Next
-                    If mon = False Then
+                    If blnMatched = False Then
 
                         uniqueBcc.Add(arrBcc(i))
                     End If
