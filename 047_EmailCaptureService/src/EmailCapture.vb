@@ -339,11 +339,11 @@ Public Class EmailCapture
     Private Function Login_MailServer(ByRef dvimp As Object) As Boolean
 
         Try
-            Dim b1 As Boolean
+            Dim blnResult As Boolean
             If Me.MAILSERVERTYPE = 1 Then
                 dvimp.Connect(Me.ServerName)
-                b1 = dvimp.Login(Me.UserEmail, Me.Userpassword)
-                If b1 = True Then
+                blnResult = dvimp.Login(Me.UserEmail, Me.Userpassword)
+                If blnResult = True Then
                     Return True
                 Else
                     Return False
@@ -353,14 +353,14 @@ Public Class EmailCapture
                 Dim UserToken As New Chilkat.JsonObject
                 UserToken.Load(Me.OAUTH2DATA)
                 UserToken.EmitCompact = 0
-                b1 = dvimp.Connect("outlook.office365.com")
-                If Not b1 Then
+                blnResult = dvimp.Connect("outlook.office365.com")
+                If Not blnResult Then
                     WriteLogEmail(dvimp.LastErrorText)
                     Return False
                 End If
                 'Login with access token
-                b1 = dvimp.Login(Me.UserEmail, UserToken.StringOf("access_token"))
-                If b1 = True Then
+                blnResult = dvimp.Login(Me.UserEmail, UserToken.StringOf("access_token"))
+                If blnResult = True Then
                     Return True
                 Else
                     'Call to refresh the token
@@ -369,8 +369,8 @@ Public Class EmailCapture
                     authtoke.ClientId = SMTPSettings.AppClientID
                     authtoke.ClientSecret = SMTPSettings.AppClientPswd
                     authtoke.RefreshToken = UserToken.StringOf("refresh_token")
-                    b1 = authtoke.RefreshAccessToken()
-                    If b1 = False Then
+                    blnResult = authtoke.RefreshAccessToken()
+                    If blnResult = False Then
                         'Call to refresh the token failed - you must re-do the initial code/authorization acquisition.
                         WriteLogEmail(authtoke.LastErrorText)
                         Me.OAUTH2CONNECTED = False
@@ -387,8 +387,8 @@ Public Class EmailCapture
                     UserToken.UpdateString("refresh_token", authtoke.RefreshToken)
                     'Update the UserToken... 
                     Me.OAUTH2DATA = UserToken.Emit()
-                    b1 = dvimp.Login(Me.UserEmail, UserToken.StringOf("access_token"))
-                    If b1 = True Then
+                    blnResult = dvimp.Login(Me.UserEmail, UserToken.StringOf("access_token"))
+                    If blnResult = True Then
                         'Login with updated UserToken data
                         objDBTemp.cmdExecuteNonQuery("UPDATE EMAILCAPTUREDETAIL SET OAUTH2DATA = '" & Me.OAUTH2DATA.Replace("'", "''") & "', OAUTH2CONNECTED='TRUE' WHERE EMAILCAPTUREID =" & Me.CaptureID)
                         authtoke.Dispose()
