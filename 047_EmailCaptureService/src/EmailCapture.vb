@@ -856,12 +856,12 @@ Public Class EmailCapture
                         Next
                         For Each prop In filteredp
                             Dim PropVal() As String
-                            Dim GetPrVal As String = GetPropertyValue(prop.PropertyValue, msg)
-                            If GetPrVal.Contains("♠") Then
-                                PropVal = GetPrVal.Split("♠")
+                            Dim strPropValue As String = GetPropertyValue(prop.PropertyValue, msg)
+                            If strPropValue.Contains("♠") Then
+                                PropVal = strPropValue.Split("♠")
                             Else
                                 ReDim PropVal(1)
-                                PropVal(0) = GetPrVal
+                                PropVal(0) = strPropValue
                             End If
                             For x = 0 To PropVal.Length - 2
                                 drFile = dsFile.Tables("FILEPROPERTIES").NewRow()
@@ -978,12 +978,12 @@ Public Class EmailCapture
                         For Each prop In filteredp
                             Dim bodySaveLocation As String = emailSaveLocation
                             Dim PropVal() As String
-                            Dim GetPrVal As String = GetPropertyValue(prop.PropertyValue, msg)
-                            If GetPrVal.Contains("♠") Then
-                                PropVal = GetPrVal.Split("♠")
+                            Dim strPropValue As String = GetPropertyValue(prop.PropertyValue, msg)
+                            If strPropValue.Contains("♠") Then
+                                PropVal = strPropValue.Split("♠")
                             Else
                                 ReDim PropVal(1)
-                                PropVal(0) = GetPrVal
+                                PropVal(0) = strPropValue
                             End If
                             For x = 0 To PropVal.Length - 2
                                 drFile = dsFile.Tables("FILEPROPERTIES").NewRow()
