@@ -374,7 +374,7 @@ namespace EvneTor
             return functionReturnValue;
         }
 
-        private bool PDFFromFileStream(Stream strFilestrm)
+        private bool PDFFromFileStream(Stream fileStream)
         {
             bool functionReturnValue = false;
 
@@ -388,7 +388,7 @@ namespace EvneTor
                     PdfViewer1.Visible = true;
                 }
 
-                PdfViewer1.LoadDocument(strFilestrm);
+                PdfViewer1.LoadDocument(fileStream);
                 functionReturnValue = true;
             }
             catch (Exception ex)
