@@ -647,7 +647,7 @@ Public Class dvEmailReader
         Catch ex As Exception
             WriteLogError(LogLocation.Client, ex)
             If ex.Message = My.Resources.Err_OpenException Then
-                Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " + CStr(strFile), AppWinStyle.NormalFocus)
+                Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " + strFile, AppWinStyle.NormalFocus)
             End If
         End Try
     End Sub
