@@ -275,7 +275,7 @@ Public Class CustomFieldsControl
                 End If
                 If i <> 0 Then
                     If tempid = gvCustomFields.GetRowCellValue(i, "CUSTFIELDID") And gvCustomFields.GetRowCellValue(i, "CUSTFIELDVALUE").ToString.Trim = "" Then
-                        Dim nrow As DataRow = CType(CType(gvCustomFields.GetRow(i), DataRowView).Row, DataRow)
+                        Dim nrow As DataRow = CType(gvCustomFields.GetRow(i), DataRowView).Row
                         CType(gdCustomFields.DataSource, DataTable).Rows.Remove(nrow)
                     End If
                 End If
@@ -463,7 +463,7 @@ Public Class CustomFieldsControl
                     End If
                     If i <> 0 Then
                         If tempid = gvCustomFields.GetRowCellValue(i, "CUSTFIELDID") And gvCustomFields.GetRowCellValue(i, "CUSTFIELDVALUE").ToString.Trim = "" Then
-                            Dim nrow As DataRow = CType(CType(gvCustomFields.GetRow(i), DataRowView).Row, DataRow)
+                            Dim nrow As DataRow = CType(gvCustomFields.GetRow(i), DataRowView).Row
                             CType(gdCustomFields.DataSource, DataTable).Rows.Remove(nrow)
                         End If
                     End If
