@@ -553,8 +553,8 @@ Public Class EmailAlert
                 ' Record reminders pack the sender as name, ChrW(9824), address. Part 0 is the
                 ' display name and part 1 the address. Other rows use SMTPSettings.SenderName.
                 If dtEmail.Rows(kount).Item("EMAILFROM").ToString.Contains("♠") Then
-                    Dim isDef() As String = dtEmail.Rows(kount).Item("EMAILFROM").ToString.Split(ChrW(9824))
-                    strFlag = clsSendEmail.SendEmail(dtEmail.Rows(kount).Item("EMAILTO").ToString, dtEmail.Rows(kount).Item("EMAILBCC").ToString, dtEmail.Rows(kount).Item("EMAILCC").ToString, isDef(1), dtEmail.Rows(kount).Item("EMAILSUBJECT").ToString, dtEmail.Rows(kount).Item("EMAILBODY").ToString, FilesToAttach, SMTPSettings.SMTPHost, SMTPSettings.PortNo, SMTPSettings.UserName, SMTPSettings.Pwd, SMTPSettings.EnabledSSL, isDef(0))
+                    Dim arrSender() As String = dtEmail.Rows(kount).Item("EMAILFROM").ToString.Split(ChrW(9824))
+                    strFlag = clsSendEmail.SendEmail(dtEmail.Rows(kount).Item("EMAILTO").ToString, dtEmail.Rows(kount).Item("EMAILBCC").ToString, dtEmail.Rows(kount).Item("EMAILCC").ToString, arrSender(1), dtEmail.Rows(kount).Item("EMAILSUBJECT").ToString, dtEmail.Rows(kount).Item("EMAILBODY").ToString, FilesToAttach, SMTPSettings.SMTPHost, SMTPSettings.PortNo, SMTPSettings.UserName, SMTPSettings.Pwd, SMTPSettings.EnabledSSL, arrSender(0))
                 Else
                     strFlag = clsSendEmail.SendEmail(dtEmail.Rows(kount).Item("EMAILTO").ToString, dtEmail.Rows(kount).Item("EMAILBCC").ToString, dtEmail.Rows(kount).Item("EMAILCC").ToString, dtEmail.Rows(kount).Item("EMAILFROM").ToString, dtEmail.Rows(kount).Item("EMAILSUBJECT").ToString, dtEmail.Rows(kount).Item("EMAILBODY").ToString, FilesToAttach, SMTPSettings.SMTPHost, SMTPSettings.PortNo, SMTPSettings.UserName, SMTPSettings.Pwd, SMTPSettings.EnabledSSL, SMTPSettings.SenderName)
                 End If
