@@ -86,7 +86,7 @@ Public Class frmOption
             End If
         End Try
     End Sub
-    Private Sub btnIgnoreList_Click_1(sender As Object, e As EventArgs) Handles btnIgnoreList.Click
+    Private Sub btnIgnoreList_Click(sender As Object, e As EventArgs) Handles btnIgnoreList.Click
         Try
             Using frm As New frmIgnoreList
                 frm.ShowDialog()
