@@ -196,7 +196,7 @@ Public Class ctlDocumentNotes
         End Try
     End Sub
 
-    Private Sub cmdNoteShow_Click_1(sender As Object, e As EventArgs) Handles cmdNoteShow.Click
+    Private Sub cmdNoteShow_Click(sender As Object, e As EventArgs) Handles cmdNoteShow.Click
         Try
             ShowNotes()
         Catch ex As Exception
