@@ -609,8 +609,8 @@ IRibbonExtensibility
                 If blnMSOfficeSaveOverride = True Then
                     If Application.Presentations.Count > 0 And blnCheckinClose = False And Pres.ReadOnly = False And Pres.Saved = False Then
 
-                        Dim message As Long = ShowMessageBox()
-                        If message = vbYes Then
+                        Dim savetoDoc As Long = ShowMessageBox()
+                        If savetoDoc = vbYes Then
 
                             ' The local-save switch is the inverse of the server's
                             ' remove-local-save setting. SavetoMelranex passes it to the IPC
@@ -635,15 +635,15 @@ IRibbonExtensibility
                                 End If
 
                             End If
-                        ElseIf message = DialogResult.Cancel Then
+                        ElseIf savetoDoc = DialogResult.Cancel Then
                             Cancel = True
-                        ElseIf message = DialogResult.No Then
+                        ElseIf savetoDoc = DialogResult.No Then
 
                             ' No discards the changes: the active deck is marked as saved so the
                             ' host closes it without its own prompt.
                             Cancel = False
                             Application.ActivePresentation.Saved = True
-                        ElseIf message = DialogResult.Ignore Then
+                        ElseIf savetoDoc = DialogResult.Ignore Then
                             Cancel = False
                         End If
 
