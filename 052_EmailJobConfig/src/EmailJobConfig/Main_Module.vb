@@ -150,11 +150,11 @@ Public Module Main_Module
                             If emailjobconfig.Applyto = ApplyTo.FileOnly Then
                                 ' The first argument follows the ApplyTo value (0, 1, 2). The
                                 ' fourth follows the interval (0 days, 1 weeks, 2 months).
-                                dtfiles = emailjobconfig.getMissedFileID(0, ProfileId, PropertyID, 0, SendEmailTime, slotDate)
+                                dtfiles = emailjobconfig.getMissedFileID(ApplyTo.FileOnly, ProfileId, PropertyID, EmailInterval.Days, SendEmailTime, slotDate)
                             ElseIf emailjobconfig.Applyto = ApplyTo.FolderOnly Then
-                                dtfiles = emailjobconfig.getMissedFileID(1, ProfileId, PropertyID, 0, SendEmailTime, slotDate)
+                                dtfiles = emailjobconfig.getMissedFileID(ApplyTo.FolderOnly, ProfileId, PropertyID, EmailInterval.Days, SendEmailTime, slotDate)
                             Else
-                                dtfiles = emailjobconfig.getMissedFileID(2, ProfileId, PropertyID, 0, SendEmailTime, slotDate)
+                                dtfiles = emailjobconfig.getMissedFileID(ApplyTo.FilesAndFolders, ProfileId, PropertyID, EmailInterval.Days, SendEmailTime, slotDate)
                             End If
                             'Added code Change in terms of Sub Folder Path Changes, (1777)  Starts Here
                             dtfiles.Columns.Add("FULLPATH")
@@ -230,11 +230,11 @@ Public Module Main_Module
 
                             Dim dtfiles As New DataTable
                             If emailjobconfig.Applyto = ApplyTo.FileOnly Then
-                                dtfiles = emailjobconfig.getMissedFileID(0, ProfileId, PropertyID, 1, SendEmailTime, slotDate)
+                                dtfiles = emailjobconfig.getMissedFileID(ApplyTo.FileOnly, ProfileId, PropertyID, EmailInterval.Weeks, SendEmailTime, slotDate)
                             ElseIf emailjobconfig.Applyto = ApplyTo.FolderOnly Then
-                                dtfiles = emailjobconfig.getMissedFileID(1, ProfileId, PropertyID, 1, SendEmailTime, slotDate)
+                                dtfiles = emailjobconfig.getMissedFileID(ApplyTo.FolderOnly, ProfileId, PropertyID, EmailInterval.Weeks, SendEmailTime, slotDate)
                             Else
-                                dtfiles = emailjobconfig.getMissedFileID(2, ProfileId, PropertyID, 1, SendEmailTime, slotDate)
+                                dtfiles = emailjobconfig.getMissedFileID(ApplyTo.FilesAndFolders, ProfileId, PropertyID, EmailInterval.Weeks, SendEmailTime, slotDate)
                             End If
                             'Added code Change in terms of Sub Folder Path Changes, (1777)  Starts Here
                             dtfiles.Columns.Add("FULLPATH")
@@ -289,11 +289,11 @@ Public Module Main_Module
 
                             Dim dtfiles As New DataTable
                             If emailjobconfig.Applyto = ApplyTo.FileOnly Then
-                                dtfiles = emailjobconfig.getMissedFileID(0, ProfileId, PropertyID, 2, SendEmailTime, slotDate)
+                                dtfiles = emailjobconfig.getMissedFileID(ApplyTo.FileOnly, ProfileId, PropertyID, EmailInterval.Months, SendEmailTime, slotDate)
                             ElseIf emailjobconfig.Applyto = ApplyTo.FolderOnly Then
-                                dtfiles = emailjobconfig.getMissedFileID(1, ProfileId, PropertyID, 2, SendEmailTime, slotDate)
+                                dtfiles = emailjobconfig.getMissedFileID(ApplyTo.FolderOnly, ProfileId, PropertyID, EmailInterval.Months, SendEmailTime, slotDate)
                             Else
-                                dtfiles = emailjobconfig.getMissedFileID(2, ProfileId, PropertyID, 2, SendEmailTime, slotDate)
+                                dtfiles = emailjobconfig.getMissedFileID(ApplyTo.FilesAndFolders, ProfileId, PropertyID, EmailInterval.Months, SendEmailTime, slotDate)
                             End If
                             'Added code Change in terms of Sub Folder Path Changes, (1777)  Starts Here
                             dtfiles.Columns.Add("FULLPATH")
@@ -330,11 +330,11 @@ Public Module Main_Module
             ' These are the same dwm values as the EmailInterval members.
             Dim ChkSchedulerDay1 As Integer
             If emailjobconfig.SendEmailInterval = EmailInterval.Days Then
-                ChkSchedulerDay1 = 0
+                ChkSchedulerDay1 = EmailInterval.Days
             ElseIf emailjobconfig.SendEmailInterval = EmailInterval.Months Then
-                ChkSchedulerDay1 = 2
+                ChkSchedulerDay1 = EmailInterval.Months
             Else
-                ChkSchedulerDay1 = 1
+                ChkSchedulerDay1 = EmailInterval.Weeks
             End If
 
             If emailjobconfig.QualifyExact = True Then
@@ -349,11 +349,11 @@ Public Module Main_Module
             ' Unlike the catch-up calls, no slot date is passed here.
             Dim dt1 As New DataTable
             If emailjobconfig.Applyto = ApplyTo.FileOnly Then
-                dt1 = emailjobconfig.getFileID(0, ProfileId, PropertyID, ChkSchedulerDay1, SendEmailTime)
+                dt1 = emailjobconfig.getFileID(ApplyTo.FileOnly, ProfileId, PropertyID, ChkSchedulerDay1, SendEmailTime)
             ElseIf emailjobconfig.Applyto = ApplyTo.FolderOnly Then
-                dt1 = emailjobconfig.getFileID(1, ProfileId, PropertyID, ChkSchedulerDay1, SendEmailTime)
+                dt1 = emailjobconfig.getFileID(ApplyTo.FolderOnly, ProfileId, PropertyID, ChkSchedulerDay1, SendEmailTime)
             Else
-                dt1 = emailjobconfig.getFileID(2, ProfileId, PropertyID, ChkSchedulerDay1, SendEmailTime)
+                dt1 = emailjobconfig.getFileID(ApplyTo.FilesAndFolders, ProfileId, PropertyID, ChkSchedulerDay1, SendEmailTime)
             End If
             'Added code Change in terms of Sub Folder Path Changes, (1777)  Starts Here
             dt1.Columns.Add("FULLPATH")
