@@ -328,13 +328,13 @@ Public Module Main_Module
             '****** Retrieve Files that in the current day slot
             SendEmailTime = emailjobconfig.SendEmailTime
             ' These are the same dwm values as the EmailInterval members.
-            Dim ChkSchedulerDay1 As Integer
+            Dim intDayFormat As Integer
             If emailjobconfig.SendEmailInterval = EmailInterval.Days Then
-                ChkSchedulerDay1 = EmailInterval.Days
+                intDayFormat = EmailInterval.Days
             ElseIf emailjobconfig.SendEmailInterval = EmailInterval.Months Then
-                ChkSchedulerDay1 = EmailInterval.Months
+                intDayFormat = EmailInterval.Months
             Else
-                ChkSchedulerDay1 = EmailInterval.Weeks
+                intDayFormat = EmailInterval.Weeks
             End If
 
             If emailjobconfig.QualifyExact = True Then
@@ -349,11 +349,11 @@ Public Module Main_Module
             ' Unlike the catch-up calls, no slot date is passed here.
             Dim dt1 As New DataTable
             If emailjobconfig.Applyto = ApplyTo.FileOnly Then
-                dt1 = emailjobconfig.getFileID(ApplyTo.FileOnly, ProfileId, PropertyID, ChkSchedulerDay1, SendEmailTime)
+                dt1 = emailjobconfig.getFileID(ApplyTo.FileOnly, ProfileId, PropertyID, intDayFormat, SendEmailTime)
             ElseIf emailjobconfig.Applyto = ApplyTo.FolderOnly Then
-                dt1 = emailjobconfig.getFileID(ApplyTo.FolderOnly, ProfileId, PropertyID, ChkSchedulerDay1, SendEmailTime)
+                dt1 = emailjobconfig.getFileID(ApplyTo.FolderOnly, ProfileId, PropertyID, intDayFormat, SendEmailTime)
             Else
-                dt1 = emailjobconfig.getFileID(ApplyTo.FilesAndFolders, ProfileId, PropertyID, ChkSchedulerDay1, SendEmailTime)
+                dt1 = emailjobconfig.getFileID(ApplyTo.FilesAndFolders, ProfileId, PropertyID, intDayFormat, SendEmailTime)
             End If
             'Added code Change in terms of Sub Folder Path Changes, (1777)  Starts Here
             dt1.Columns.Add("FULLPATH")
