@@ -560,9 +560,9 @@ Public Class EmailCapture
                                         If eml.LocalDate > LastFetchOn OrElse LastFetchOn Is Nothing Then
 
                                             dsFile = New DataSet()
-                                            Dim int_seq_msg1 As Integer = CInt(eml.GetImapUid())
+                                            Dim intImapUid As Integer = CInt(eml.GetImapUid())
                                             Dim int_Seen_flag As Integer = dvimp.GetMailFlag(eml, "\Seen")
-                                            eml = dvimp.FetchSingle(CType(int_seq_msg1, UInteger), True)
+                                            eml = dvimp.FetchSingle(CType(intImapUid, UInteger), True)
                                             If Not String.IsNullOrEmpty(Me.EmailFilling.AttachmentSaveLocation) Then
                                                 dvattachmentpathexist = True
                                                 bAttachmentDown = DownloadAttachment(eml, emailfillingid)
