@@ -51,7 +51,7 @@ Module ModMain
     Public version As String = ""
     Public objdb As DBOperation.clsSQLDBOperation
     Private sqlInstanceName, DBName, SApwd As String
-    Private str As String
+    Private strConn As String
     Private DVsa As String
     Public StrTag As String
     Public arrParam As ArrayList
@@ -357,8 +357,8 @@ Module ModMain
             SApwd = DecryptString(SApwd, "", False)
             ' The SQL login name is fixed. Only the server, database and password come from the
             ' registry.
-            str = GetSQLConnectionStringBuilder(sqlInstanceName, "DVSBSA", SApwd, DBName, "True", "True", Nothing, Nothing, "True")
-            objdb = New clsSQLDBOperation(str)
+            strConn = GetSQLConnectionStringBuilder(sqlInstanceName, "DVSBSA", SApwd, DBName, "True", "True", Nothing, Nothing, "True")
+            objdb = New clsSQLDBOperation(strConn)
         Catch ex As Exception
             WriteLog(ex.ToString)
             If show_error = True Then
