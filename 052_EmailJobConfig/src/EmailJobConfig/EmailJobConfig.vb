@@ -328,7 +328,7 @@ Public Class EmailJobConfig
     ''' </summary>
     Public Sub GetDetails(ByVal JobId As Integer) Implements IEmailJobConfig.GetDetails
 
-        Dim dt As DataSet = New DataSet()
+        Dim ds As DataSet = New DataSet()
         Dim sqlFields As ArrayList = New ArrayList()
         Dim sqlValues As ArrayList = New ArrayList()
         Try
@@ -337,76 +337,76 @@ Public Class EmailJobConfig
             sqlFields.Add("JOBID")
             sqlValues.Add(JobId)
 
-            dt = objDB.storeProcedureDataset("GET_EMAILCONFIGURATION", sqlFields, sqlValues, Nothing, Nothing, Nothing, Nothing)
+            ds = objDB.storeProcedureDataset("GET_EMAILCONFIGURATION", sqlFields, sqlValues, Nothing, Nothing, Nothing, Nothing)
             ' Me is needed because the parameter hides the property.
             Me.JobId = JobId
-            JobName = dt.Tables(0).Rows(0).Item("JOBNAME").ToString
+            JobName = ds.Tables(0).Rows(0).Item("JOBNAME").ToString
             ' An empty FOLDERLIST gives a list holding one empty string, not an empty list.
-            Dim FID As String = dt.Tables(0).Rows(0).Item("FOLDERLIST")
+            Dim FID As String = ds.Tables(0).Rows(0).Item("FOLDERLIST")
             Dim lFolders As List(Of String) = FID.Split(",").ToList
             FolderId = lFolders
-            Applyto = CInt(dt.Tables(0).Rows(0).Item("APPLYTO").ToString)
-            ProfileId = dt.Tables(0).Rows(0).Item("RULEFORPROFILE").ToString
-            PropertyId = dt.Tables(0).Rows(0).Item("RULEFORINDEX").ToString
+            Applyto = CInt(ds.Tables(0).Rows(0).Item("APPLYTO").ToString)
+            ProfileId = ds.Tables(0).Rows(0).Item("RULEFORPROFILE").ToString
+            PropertyId = ds.Tables(0).Rows(0).Item("RULEFORINDEX").ToString
             ' A true bit means After and false means Before.
-            If dt.Tables(0).Rows(0).Item("SENDEMAILDURATION") = True Then
+            If ds.Tables(0).Rows(0).Item("SENDEMAILDURATION") = True Then
                 SendEmailDuration = EmailDuration.After
             Else
                 SendEmailDuration = EmailDuration.Before
             End If
 
-            SendEmailTime = dt.Tables(0).Rows(0).Item("SENDEMAILTIME")
+            SendEmailTime = ds.Tables(0).Rows(0).Item("SENDEMAILTIME")
 
             ' 0 is Days, 1 is Weeks and any other value is Months.
-            If dt.Tables(0).Rows(0).Item("SENDEMAILINTERVAL") = 0 Then
+            If ds.Tables(0).Rows(0).Item("SENDEMAILINTERVAL") = 0 Then
                 SendEmailInterval = EmailInterval.Days
-            ElseIf dt.Tables(0).Rows(0).Item("SENDEMAILINTERVAL") = 1 Then
+            ElseIf ds.Tables(0).Rows(0).Item("SENDEMAILINTERVAL") = 1 Then
                 SendEmailInterval = EmailInterval.Weeks
             Else
                 SendEmailInterval = EmailInterval.Months
             End If
 
             ' A true bit means PM and false means AM.
-            If dt.Tables(0).Rows(0).Item("EMAILAMPM") = True Then
+            If ds.Tables(0).Rows(0).Item("EMAILAMPM") = True Then
                 TimeFormat = DayTimeformat.PM
             Else
                 TimeFormat = DayTimeformat.AM
             End If
 
 
-            EmailResendTime = dt.Tables(0).Rows(0).Item("EMAILRESENDTIME").ToString
-            Addcriteria = dt.Tables(0).Rows(0).Item("ADDCRITERIA")
-            Addindexname = dt.Tables(0).Rows(0).Item("ADDINDEXNAME")
-            Addisnotis = dt.Tables(0).Rows(0).Item("ADDISNOTIS")
-            Addvalue = dt.Tables(0).Rows(0).Item("ADDVALUE")
-            QualifyExact = dt.Tables(0).Rows(0).Item("QUALIFYEXACT")
-            Weekday = Integer.Parse(dt.Tables(0).Rows(0).Item("WEEKDAY"))
-            Monthday = Integer.Parse(dt.Tables(0).Rows(0).Item("MONTHDAY"))
-            Runjob = dt.Tables(0).Rows(0).Item("RUNJOB")
-            AddExtracriteria = dt.Tables(0).Rows(0).Item("ADDEXTRACRITERIA")
-            AddExtraindexname = dt.Tables(0).Rows(0).Item("ADDEXTRAINDEXNAME")
-            AddExtraisnotis = dt.Tables(0).Rows(0).Item("ADDEXTRAISNOTIS")
-            AddExtravalue = dt.Tables(0).Rows(0).Item("ADDEXTRAVALUE")
-            UserGroupIDs = dt.Tables(0).Rows(0).Item("USERGROUPIDS")
-            IsConsolidatedEmail = dt.Tables(0).Rows(0).Item("ISCONSOLIDATEEMAIL")
-            Lastrundate = dt.Tables(0).Rows(0).Item("LASTRUNDATE").ToString
-            Username = dt.Tables(0).Rows(0).Item("USERNAME").ToString
+            EmailResendTime = ds.Tables(0).Rows(0).Item("EMAILRESENDTIME").ToString
+            Addcriteria = ds.Tables(0).Rows(0).Item("ADDCRITERIA")
+            Addindexname = ds.Tables(0).Rows(0).Item("ADDINDEXNAME")
+            Addisnotis = ds.Tables(0).Rows(0).Item("ADDISNOTIS")
+            Addvalue = ds.Tables(0).Rows(0).Item("ADDVALUE")
+            QualifyExact = ds.Tables(0).Rows(0).Item("QUALIFYEXACT")
+            Weekday = Integer.Parse(ds.Tables(0).Rows(0).Item("WEEKDAY"))
+            Monthday = Integer.Parse(ds.Tables(0).Rows(0).Item("MONTHDAY"))
+            Runjob = ds.Tables(0).Rows(0).Item("RUNJOB")
+            AddExtracriteria = ds.Tables(0).Rows(0).Item("ADDEXTRACRITERIA")
+            AddExtraindexname = ds.Tables(0).Rows(0).Item("ADDEXTRAINDEXNAME")
+            AddExtraisnotis = ds.Tables(0).Rows(0).Item("ADDEXTRAISNOTIS")
+            AddExtravalue = ds.Tables(0).Rows(0).Item("ADDEXTRAVALUE")
+            UserGroupIDs = ds.Tables(0).Rows(0).Item("USERGROUPIDS")
+            IsConsolidatedEmail = ds.Tables(0).Rows(0).Item("ISCONSOLIDATEEMAIL")
+            Lastrundate = ds.Tables(0).Rows(0).Item("LASTRUNDATE").ToString
+            Username = ds.Tables(0).Rows(0).Item("USERNAME").ToString
             listId = New List(Of String)
 
-            FromEmail = dt.Tables(1).Rows(0).Item("FROMEMAIL")
-            FromName = dt.Tables(1).Rows(0).Item("FROMNAME")
-            EmailTo = dt.Tables(1).Rows(0).Item("EMAILTO")
-            EmailCC = dt.Tables(1).Rows(0).Item("EMAILCC")
-            EmailBcc = dt.Tables(1).Rows(0).Item("EMAILBCC")
-            Subject = dt.Tables(1).Rows(0).Item("SUBJECT")
+            FromEmail = ds.Tables(1).Rows(0).Item("FROMEMAIL")
+            FromName = ds.Tables(1).Rows(0).Item("FROMNAME")
+            EmailTo = ds.Tables(1).Rows(0).Item("EMAILTO")
+            EmailCC = ds.Tables(1).Rows(0).Item("EMAILCC")
+            EmailBcc = ds.Tables(1).Rows(0).Item("EMAILBCC")
+            Subject = ds.Tables(1).Rows(0).Item("SUBJECT")
 
             ' Each row's ATTACHMENTID is one AttachmentFileNamePath entry, either a path or
             ' "DYNAMICFILEFOLDERID".
-            For i As Integer = 0 To dt.Tables(2).Rows.Count - 1
-                AttachmentFileNamePath.Add(dt.Tables(2).Rows(i).Item("ATTACHMENTID").ToString)
-                listId.Add(dt.Tables(2).Rows(i).Item("ATTACHMENTID").ToString)
+            For i As Integer = 0 To ds.Tables(2).Rows.Count - 1
+                AttachmentFileNamePath.Add(ds.Tables(2).Rows(i).Item("ATTACHMENTID").ToString)
+                listId.Add(ds.Tables(2).Rows(i).Item("ATTACHMENTID").ToString)
             Next
-            EmailBody = dt.Tables(1).Rows(0).Item("EMAILBODY")
+            EmailBody = ds.Tables(1).Rows(0).Item("EMAILBODY")
 
         Catch ex As Exception
             WriteLogServer(ex.ToString())
@@ -414,7 +414,7 @@ Public Class EmailJobConfig
                 MessageBox.Show(ex.ToString())
             End If
         Finally
-            dt.Dispose()
+            ds.Dispose()
             sqlFields = Nothing
             sqlValues = Nothing
         End Try
