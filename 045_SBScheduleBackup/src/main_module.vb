@@ -770,20 +770,20 @@ Module main_module
     Public Sub DeleteFolder(ByVal dirName As String)
         Try
 
-            Dim dr As New DirectoryInfo(dirName)
-            Dim di As DirectoryInfo() = dr.GetDirectories
+            Dim dirInfo As New DirectoryInfo(dirName)
+            Dim di As DirectoryInfo() = dirInfo.GetDirectories
             Dim i As Short
             For i = 0 To (di.Length - 1)
                 DeleteFolder(di(i).FullName)
             Next
-            Dim fi As FileInfo() = dr.GetFiles
+            Dim fi As FileInfo() = dirInfo.GetFiles
             For i = 0 To (fi.Length - 1)
                 ' Remove the ReadOnly and system attributes from the file.
                 fi(i).Attributes = FileAttributes.Normal
                 ' Delete the file.
                 File.Delete(fi(i).FullName)
             Next
-            dr.Attributes = FileAttributes.Normal
+            dirInfo.Attributes = FileAttributes.Normal
             Directory.Delete(dirName)
 
         Catch ex As Exception
@@ -806,12 +806,12 @@ Module main_module
             fsize = 0
             flag = FolderPath
         End If
-        Dim dr As New DirectoryInfo(FolderPath)
+        Dim dirInfo As New DirectoryInfo(FolderPath)
 
         Dim i As Short
         ' First, process all the files directly under this folder 
-        Dim di As DirectoryInfo() = dr.GetDirectories
-        Dim fi As FileInfo() = dr.GetFiles
+        Dim di As DirectoryInfo() = dirInfo.GetDirectories
+        Dim fi As FileInfo() = dirInfo.GetFiles
         For i = 0 To (fi.Length - 1)
             fsize = fsize + fi(i).Length
         Next
