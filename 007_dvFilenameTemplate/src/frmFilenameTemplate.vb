@@ -154,25 +154,25 @@ Public Class frmFilenameTemplate
                     tbstITem.AddItem(barItem)
                     AddHandler barItem.ItemClick, AddressOf barbtnitem_itemclick
 
-                    Dim barItem1 As New BarButtonItem(BarManager1, "<<" & dtIndex.Rows(ColCnt)("PROPERTYNAME").ToString & ": DD>>")
-                    barItem1.Tag = dtIndex.Rows(ColCnt)("PROPERTYID").ToString & ": DD"
-                    tbstITem.AddItem(barItem1)
-                    AddHandler barItem1.ItemClick, AddressOf barbtnitem_itemclick
+                    Dim barItemDD As New BarButtonItem(BarManager1, "<<" & dtIndex.Rows(ColCnt)("PROPERTYNAME").ToString & ": DD>>")
+                    barItemDD.Tag = dtIndex.Rows(ColCnt)("PROPERTYID").ToString & ": DD"
+                    tbstITem.AddItem(barItemDD)
+                    AddHandler barItemDD.ItemClick, AddressOf barbtnitem_itemclick
 
-                    Dim barItem2 As New BarButtonItem(BarManager1, "<<" & dtIndex.Rows(ColCnt)("PROPERTYNAME").ToString & ": MM>>")
-                    barItem2.Tag = dtIndex.Rows(ColCnt)("PROPERTYID").ToString & ":MM"
-                    tbstITem.AddItem(barItem2)
-                    AddHandler barItem2.ItemClick, AddressOf barbtnitem_itemclick
+                    Dim barItemMM As New BarButtonItem(BarManager1, "<<" & dtIndex.Rows(ColCnt)("PROPERTYNAME").ToString & ": MM>>")
+                    barItemMM.Tag = dtIndex.Rows(ColCnt)("PROPERTYID").ToString & ":MM"
+                    tbstITem.AddItem(barItemMM)
+                    AddHandler barItemMM.ItemClick, AddressOf barbtnitem_itemclick
 
-                    Dim barItem3 As New BarButtonItem(BarManager1, "<<" & dtIndex.Rows(ColCnt)("PROPERTYNAME").ToString & ": MMM>>")
-                    barItem3.Tag = dtIndex.Rows(ColCnt)("PROPERTYID").ToString & ": MMM"
-                    tbstITem.AddItem(barItem3)
-                    AddHandler barItem3.ItemClick, AddressOf barbtnitem_itemclick
+                    Dim barItemMMM As New BarButtonItem(BarManager1, "<<" & dtIndex.Rows(ColCnt)("PROPERTYNAME").ToString & ": MMM>>")
+                    barItemMMM.Tag = dtIndex.Rows(ColCnt)("PROPERTYID").ToString & ": MMM"
+                    tbstITem.AddItem(barItemMMM)
+                    AddHandler barItemMMM.ItemClick, AddressOf barbtnitem_itemclick
 
-                    Dim barItem4 As New BarButtonItem(BarManager1, "<<" & dtIndex.Rows(ColCnt)("PROPERTYNAME").ToString & ": YYYY>>")
-                    barItem4.Tag = dtIndex.Rows(ColCnt)("PROPERTYID").ToString & ": YYYY"
-                    tbstITem.AddItem(barItem4)
-                    AddHandler barItem4.ItemClick, AddressOf barbtnitem_itemclick
+                    Dim barItemYYYY As New BarButtonItem(BarManager1, "<<" & dtIndex.Rows(ColCnt)("PROPERTYNAME").ToString & ": YYYY>>")
+                    barItemYYYY.Tag = dtIndex.Rows(ColCnt)("PROPERTYID").ToString & ": YYYY"
+                    tbstITem.AddItem(barItemYYYY)
+                    AddHandler barItemYYYY.ItemClick, AddressOf barbtnitem_itemclick
 
 
                 Else
