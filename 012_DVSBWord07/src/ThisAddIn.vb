@@ -432,12 +432,12 @@ IRibbonExtensibility
             blnCheckinClose = False
 
             Dim MissingValue As Object = System.Reflection.Missing.Value
-            Dim FoundPresentation As Word.Document = Application.Documents.Add()
+            Dim FoundDocument As Word.Document = Application.Documents.Add()
             Dim slideIndex As Object = 0
             Dim slideCount As Object = 0
             ' Slide index 0 inserts at the start, and 1 to -1 takes every slide in the file into
             ' the new untitled deck.
-            FoundPresentation.Range.InsertFile(dvfilename)
+            FoundDocument.Range.InsertFile(dvfilename)
 
             ' Deleting happens only after the slides are copied. The new deck has no path, so a
             ' later save goes through the unsaved-deck branch again.
