@@ -156,7 +156,7 @@ Public Class ctrlEmailLog
                     ' Each entry is cut to the text after its last backslash.
                     ' "C:\a\b.pdf,D:\c.doc" becomes "b.pdf, c.doc". At i = 0 strfiles is
                     ' overwritten, so the list returned by the query is no longer kept.
-                    Dim strarr() As String = strfiles.Split(",").ToArray
+                    Dim strarr() As String = strfiles.Split(",")
                     For i As Integer = 0 To strarr.Count - 1
                         If i = 0 Then
                             strfiles = strarr(i).ToString
