@@ -708,9 +708,9 @@ Module main_module
                 Dim strfileName As String = Str.Last
                 If strfileName.ToUpper.EndsWith(".BAK") Then
                     Dim strLen As Integer = strfileName.Length
-                    Dim spaceSep As Integer = strfileName.Split(" "c).ToArray.Length - 1
-                    Dim hypheSep As Integer = strfileName.Split("-"c).ToArray.Length - 1
-                    Dim quatSep As Integer = strfileName.Split("."c).ToArray.Length - 1
+                    Dim spaceSep As Integer = strfileName.Split(" "c).Length - 1
+                    Dim hypheSep As Integer = strfileName.Split("-"c).Length - 1
+                    Dim quatSep As Integer = strfileName.Split("."c).Length - 1
                     ' Accepts only names built by backupdb1: "Full Backup " (12) + "dd-MMM-yyyy
                     ' HH.mm" (17) + ".bak" (4) = 33 characters. A one-digit stripe suffix such as
                     ' "_3" gives 35 and a two-digit one gives 36. Such a name has 3 spaces, 2
@@ -735,9 +735,9 @@ Module main_module
                 Dim strfileName As String = Str.Last
                 If strfileName.ToUpper.EndsWith(".BAK") Then
                     Dim strLen As Integer = strfileName.Length
-                    Dim spaceSep As Integer = strfileName.Split(" "c).ToArray.Length - 1
-                    Dim hypheSep As Integer = strfileName.Split("-"c).ToArray.Length - 1
-                    Dim quatSep As Integer = strfileName.Split("."c).ToArray.Length - 1
+                    Dim spaceSep As Integer = strfileName.Split(" "c).Length - 1
+                    Dim hypheSep As Integer = strfileName.Split("-"c).Length - 1
+                    Dim quatSep As Integer = strfileName.Split("."c).Length - 1
                     ' Same checks for names with no prefix: the 17-character stamp plus ".bak"
                     ' gives 21, or 23 or 24 with a suffix, and the only space is the stamp's own.
                     If ((strLen = 21 Or strLen = 23 Or strLen = 24) And spaceSep = 1 And hypheSep = 2 And quatSep = 2) Then
