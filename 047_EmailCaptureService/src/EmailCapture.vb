@@ -1644,7 +1644,7 @@ Public Class EmailCapture
 
                             Dim tag1length = (Me.EmailFilling.EmailFileName.Length)
 
-                            Dim filenameArray = strattfileName.Split("<").ToArray()
+                            Dim filenameArray = strattfileName.Split("<")
 
 
                             For csi = 0 To filenameArray.Count() - 1
@@ -1810,7 +1810,7 @@ Public Class EmailCapture
             Dim tag1length = (Me.EmailFilling.EmailFileName.Length)
 
 
-            Dim filenameArray = Me.EmailFilling.EmailFileName.Split("<").ToArray()
+            Dim filenameArray = Me.EmailFilling.EmailFileName.Split("<")
 
 
             For csi = 0 To filenameArray.Count() - 1
@@ -1966,7 +1966,7 @@ Public Class EmailCapture
         path = objDBTemp.cmdExecuteScalar("SELECT DBO.NAMEPATH('" & strtmprootpath.Split("\").Last().ToString().Replace("'", "''") & "','N')", False) & strtmpfolderpath
         Dim tag1length = path.Length
 
-        Dim slotArrary = path.Split("<").ToArray()
+        Dim slotArrary = path.Split("<")
 
         For x = 0 To slotArrary.Count() - 1
             If x = 0 Then
