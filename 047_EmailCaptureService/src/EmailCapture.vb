@@ -1650,11 +1650,11 @@ Public Class EmailCapture
                             For csi = 0 To filenameArray.Count() - 1
 
                                 If csi = 0 Then
-                                    strattname = filenameArray(csi).ToString()
+                                    strattname = filenameArray(csi)
                                 Else
-                                    If filenameArray(csi).ToString() <> "" Then
-                                        Dim valueofeach = filenameArray(csi).ToString().Split(">").Last().ToString()
-                                        Dim escapevalwhile = filenameArray(csi).ToString().Substring(0, filenameArray(csi).ToString().LastIndexOf(">") - 1)
+                                    If filenameArray(csi) <> "" Then
+                                        Dim valueofeach = filenameArray(csi).Split(">").Last()
+                                        Dim escapevalwhile = filenameArray(csi).Substring(0, filenameArray(csi).LastIndexOf(">") - 1)
                                         Select Case escapevalwhile
                                             Case "From Name" 'Done
                                                 strattname += IIf(String.IsNullOrEmpty(msg.FromName.ToString()), "No From Name", msg.FromName.ToString())
@@ -1816,11 +1816,11 @@ Public Class EmailCapture
             For csi = 0 To filenameArray.Count() - 1
 
                 If csi = 0 Then
-                    strExtrabodytag = filenameArray(csi).ToString()
+                    strExtrabodytag = filenameArray(csi)
                 Else
-                    If filenameArray(csi).ToString() <> "" Then
-                        Dim valueofeach = filenameArray(csi).ToString().Split(">").Last().ToString()
-                        Dim escapevalwhile = filenameArray(csi).ToString().Substring(0, filenameArray(csi).ToString().LastIndexOf(">") - 1)
+                    If filenameArray(csi) <> "" Then
+                        Dim valueofeach = filenameArray(csi).Split(">").Last()
+                        Dim escapevalwhile = filenameArray(csi).Substring(0, filenameArray(csi).LastIndexOf(">") - 1)
                         Select Case escapevalwhile
                             Case "From Name" 'Done
                                 strExtrabodytag = strExtrabodytag & IIf(String.IsNullOrEmpty(msg.FromName.ToString()), "No From Name", msg.FromName.ToString())
@@ -1970,11 +1970,11 @@ Public Class EmailCapture
 
         For x = 0 To slotArrary.Count() - 1
             If x = 0 Then
-                name = slotArrary(x).ToString()
+                name = slotArrary(x)
             Else
-                If slotArrary(x).ToString() <> "" Then
-                    Dim valueofeach = slotArrary(x).ToString().Split(">").Last().ToString()
-                    Dim escapevalwhile = slotArrary(x).ToString().Substring(0, slotArrary(x).ToString().LastIndexOf(">") - 1)
+                If slotArrary(x) <> "" Then
+                    Dim valueofeach = slotArrary(x).Split(">").Last()
+                    Dim escapevalwhile = slotArrary(x).Substring(0, slotArrary(x).LastIndexOf(">") - 1)
                     Select Case escapevalwhile
                         Case "From Name"
                             name += IIf(String.IsNullOrEmpty(msg.FromName.ToString()), "No From Name", msg.FromName.ToString())
