@@ -159,10 +159,10 @@ Public Class ctrlEmailLog
                     Dim strarr() As String = strfiles.Split(",")
                     For i As Integer = 0 To strarr.Count - 1
                         If i = 0 Then
-                            strfiles = strarr(i).ToString
-                            strfiles = strfiles.Split("\").Last.ToString
+                            strfiles = strarr(i)
+                            strfiles = strfiles.Split("\").Last
                         Else
-                            strfiles = strfiles & ", " & strarr(i).ToString.Split("\").Last.ToString
+                            strfiles = strfiles & ", " & strarr(i).Split("\").Last
                         End If
                     Next
                     txtAttachments.Text = strfiles
