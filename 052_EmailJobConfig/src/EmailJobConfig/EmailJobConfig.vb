@@ -931,7 +931,7 @@ Public Class EmailJobConfig
             ' trimming.
             For i As Integer = 0 To arrCc.Length - 1
                 For j As Integer = 0 To arrTo.Length - 1
-                    If arrCc(i).ToString.ToUpperInvariant = arrTo(j).ToString.ToUpperInvariant Then
+                    If arrCc(i).ToUpperInvariant = arrTo(j).ToUpperInvariant Then
                         blnMatched = True
                         Exit For
                     Else
@@ -951,7 +951,7 @@ Public Class EmailJobConfig
 
                 For j As Integer = 0 To UniqueCC.Count - 1
                     For k As Integer = 0 To arrTo.Length - 1
-                        If arrBcc(i).ToString.ToUpperInvariant = arrTo(k).ToString.ToUpperInvariant Or arrBcc(i).ToString.ToUpperInvariant = arrCc(j).ToString.ToUpperInvariant Then
+                        If arrBcc(i).ToUpperInvariant = arrTo(k).ToUpperInvariant Or arrBcc(i).ToUpperInvariant = arrCc(j).ToUpperInvariant Then
                             blnMatched = True
                             Exit For
                         Else
