@@ -21,7 +21,7 @@ Partial Public NotInheritable Class ThisAddIn
     ''' </summary>
     Dim CheckInFailed As Boolean = False
     ''' <summary>
-    ''' This is True while the add-in closes a deck itself, so the before-close handler skips its
+    ''' This is True while the add-in closes a document itself, so the before-close handler skips its
     ''' automatic check-in and save prompt.
     ''' </summary>
     Dim blnCheckinClose As Boolean
@@ -138,7 +138,7 @@ IRibbonExtensibility
     End Function
 #Enable Warning BC42105 ' Function doesn't return a value on all code paths
     ''' <summary>
-    ''' This shows msg2 and returns False when no presentation is open.
+    ''' This shows msg2 and returns False when no document is open.
     ''' </summary>
     Public Function IsAnyDocumentOpen() As Boolean
         If objApplication.Documents.Count = 0 Then
@@ -157,8 +157,8 @@ IRibbonExtensibility
         Try
 
 
-            ' With a single presentation left, losing focus resets the ribbon to the state used
-            ' when no deck is checked out.
+            ' With a single document left, losing focus resets the ribbon to the state used
+            ' when no document is checked out.
             If (Application.Documents.Count = 1) Then
                 IsbtnCheckin_enabled = False
                 IsbtnCheckout_enabled = True
@@ -218,7 +218,7 @@ IRibbonExtensibility
             Dim strNewPath As String = String.Empty
             Dim blnChkOut As Boolean = False
 
-            ' An empty Path means the deck has never been saved to disk. It is first written into
+            ' An empty Path means the document has never been saved to disk. It is first written into
             ' the add-in's Src folder so there is a file to send. LOCALWORKFLDR is joined without
             ' a separator, so it must end with one.
             If Application.ActiveDocument.Path = "" Then
@@ -228,9 +228,8 @@ IRibbonExtensibility
                     System.IO.Directory.CreateDirectory(DocumentPth + "Melranex\Addins\Src")
                     strFilePath = DocumentPth + "Melranex\Addins\Src\" + Application.ActiveDocument.Name
                     ' appVersion holds the first two characters of the host version: "16.0" gives
-                    ' "16". Above 11 the deck is saved as .pptx with SaveAs, so the open deck now
-                    ' points at that file. Otherwise it is saved as a .doc file, which the open
-                    ' open deck unsaved.
+                    ' "16". Above 11 the document is saved as .docx with SaveAs2, otherwise as a .doc file;
+                    ' either way the open document now points at that file.
                     If appVersion > 11 Then
                         If Not strFilePath.EndsWith(".docx") Then
                             strFilePath += ".docx"
@@ -245,7 +244,7 @@ IRibbonExtensibility
                     End If
                 End If
             Else
-                ' A deck that already has a path is looked up in the checked-out table by its full
+                ' A document that already has a path is looked up in the checked-out table by its full
                 ' name. blnChkOut is True only on this branch, which is what allows the
                 ' undo-checkout step below.
                 strchkedOutPath = ArrCheckOutDocument(Application.ActiveDocument.FullName)
@@ -267,7 +266,7 @@ IRibbonExtensibility
             clsRcvIPC.ReceiveIPCMessage(strReturnMessage)
             IsbtnSaveasNew_enabled = True
             Thread.Sleep(1000)
-            ' After saving a checked-out deck, any reply other than the two DVSV codes is followed
+            ' After saving a checked-out document, any reply other than the two DVSV codes is followed
             ' by an ADUC message for the same pair of paths. The ribbon then goes back to the
             ' checked-out state.
             If strReturnMessage <> "DVSV||||0" AndAlso strReturnMessage <> "DVSV||||2" And blnChkOut = True And Not String.IsNullOrEmpty(strchkedOutPath) And Not String.IsNullOrEmpty(strNewPath) Then
@@ -285,7 +284,7 @@ IRibbonExtensibility
 
             End If
             ' This is the only place that sets blnSaveToLocal_fromImport. DocumentBeforeClose
-            ' reads it to decide whether to mark the deck as saved. The method returns True only
+            ' reads it to decide whether to mark the document as saved. The method returns True only
             ' for replies other than these two.
             If strReturnMessage = "DVSV||||2" Then
                 blnSaveToLocal_fromImport = True
@@ -322,14 +321,14 @@ IRibbonExtensibility
             Dim strchkedOutPath As String = String.Empty
             Dim strNewPath As String = String.Empty
             Dim blnChkOut As Boolean = False
-            ' The deck is saved before the check-in message is sent, so the repository gets the
-            ' current slides from disk. FullName is read before Close because the presentation
+            ' The document is saved before the check-in message is sent, so the repository gets the
+            ' current content from disk. FullName is read before Close because the document
             ' object cannot be used after it closes.
             Application.ActiveDocument.Save()
             strchkedOutPath = ArrCheckOutDocument(Application.ActiveDocument.FullName)
             strNewPath = Application.ActiveDocument.FullName
             ' The flag follows blnClose across the Close call so that DocumentBeforeClose,
-            ' which Close raises, skips its automatic check-in. Without it the same deck would be
+            ' which Close raises, skips its automatic check-in. Without it the same document would be
             ' checked in twice. It is cleared right after the close.
             blnCheckinClose = blnClose
             If blnClose = True Then
@@ -372,8 +371,8 @@ IRibbonExtensibility
             End If
             Dim strchkedOutPath As String = ArrCheckOutDocument(Application.ActiveDocument.FullName)
             Dim strNewPath As String = Application.ActiveDocument.FullName
-            ' Setting this before Close keeps DocumentBeforeClose from checking the deck in
-            ' while its checkout is being undone. Both paths are read first because the deck is
+            ' Setting this before Close keeps DocumentBeforeClose from checking the document in
+            ' while its checkout is being undone. Both paths are read first because the document is
             ' gone after Close.
             blnCheckinClose = True
             Application.ActiveDocument.Close()
@@ -413,8 +412,8 @@ IRibbonExtensibility
 #Enable Warning BC42105 ' Function doesn't return a value on all code paths
 
     ''' <summary>
-    ''' This only acts on a deck stored in the add-in's Src folder, which is where SavetoMelranex
-    ''' puts never-saved decks. For any other deck it returns True and does nothing.
+    ''' This only acts on a document stored in the add-in's Src folder, which is where SavetoMelranex
+    ''' puts never-saved documents. For any other document it returns True and does nothing.
     ''' </summary>
     Public Function NewDocSaveAsDoc() As Boolean
         Try
@@ -424,23 +423,18 @@ IRibbonExtensibility
             If dvfilename.Contains(strfolderpath) = False Then
                 Return True
             End If
-            ' The file must be closed before its slides are copied and it is deleted. The flag
+            ' The file must be closed before its content is copied and it is deleted. The flag
             ' stops DocumentBeforeClose from treating this close as a check-in or a save
             ' prompt.
             blnCheckinClose = True
             Application.ActiveDocument.Close()
             blnCheckinClose = False
 
-            Dim MissingValue As Object = System.Reflection.Missing.Value
             Dim FoundDocument As Word.Document = Application.Documents.Add()
-            Dim slideIndex As Object = 0
-            Dim slideCount As Object = 0
-            ' Slide index 0 inserts at the start, and 1 to -1 takes every slide in the file into
-            ' the new untitled deck.
             FoundDocument.Range.InsertFile(dvfilename)
 
-            ' Deleting happens only after the slides are copied. The new deck has no path, so a
-            ' later save goes through the unsaved-deck branch again.
+            ' Deleting happens only after the content is copied. The new document has no path, so a
+            ' later save goes through the unsaved-document branch again.
             System.IO.File.Delete(dvfilename)
             Return True
         Catch ex As Exception
@@ -459,7 +453,7 @@ IRibbonExtensibility
             Dim strFilePath As String
             Dim dvfilename As String
             If Application.Documents.Count = 0 Then
-                ' "0" with an empty file name is sent when the active deck gives nothing to check
+                ' "0" with an empty file name is sent when the active document gives nothing to check
                 ' out: none is open, it is already checked out, or it is not in the open-document
                 ' table.
                 strFilePath = "0"
@@ -470,7 +464,7 @@ IRibbonExtensibility
                     strFilePath = "0"
                     dvfilename = ""
                 Else
-                    ' A deck in the add-in's local working folder, or one opened for viewing, is
+                    ' A document in the add-in's local working folder, or one opened for viewing, is
                     ' checked out under dvfilenamepath, the first path recorded on open, rather
                     ' than its own name.
                     If Application.ActiveDocument.FullName.ToString.Contains(objUserDefaults.GetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.LOCALWORKFLDR, Nothing) & "Melranex") OrElse blnOpenforview Then
@@ -552,7 +546,7 @@ IRibbonExtensibility
                     IsbtnSaveasNew_enabled = True
                 Else
 
-                    ' dvfilenamepath is set only while it is empty, so it keeps the first deck
+                    ' dvfilenamepath is set only while it is empty, so it keeps the first document
                     ' opened that was not checked out.
                     If dvfilenamepath = String.Empty Then
                         dvfilenamepath = strPath
@@ -587,13 +581,13 @@ IRibbonExtensibility
     Handles Application.DocumentBeforeClose
 
         Try
-            ' Every check-out close comes through here. When the deck is checked out and the
+            ' Every check-out close comes through here. When the document is checked out and the
             ' add-in is not closing it itself, it is checked in first. If that check-in fails, the
             ' close is cancelled so the edits stay open.
             If ArrCheckOutDocument(Pres.FullName) IsNot Nothing Then
                 Dim strChekedoutdoc As String = Pres.FullName
                 If blnCheckinClose = False Then
-                    ' blnCheckinClose is False at this call, so CheckInFile saves the deck but
+                    ' blnCheckinClose is False at this call, so CheckInFile saves the document but
                     ' does not close it again. The host is already closing it, and a second Close
                     ' would run this handler again.
                     CheckInFile(blnCheckinClose)
@@ -606,7 +600,7 @@ IRibbonExtensibility
 
 
             Else
-                ' The save prompt appears only when the server setting allows it, the deck is
+                ' The save prompt appears only when the server setting allows it, the document is
                 ' writable and has unsaved changes, and the add-in is not closing it itself.
                 If blnMSOfficeSaveOverride = True Then
                     If Application.Documents.Count > 0 And blnCheckinClose = False And Pres.ReadOnly = False And Pres.Saved = False Then
@@ -623,7 +617,7 @@ IRibbonExtensibility
                                 blnEnableLocalSave = True
                             End If
                             ' After Yes the close is always cancelled. When the save did not
-                            ' succeed and no local-save reply came back, the active deck is marked
+                            ' succeed and no local-save reply came back, the active document is marked
                             ' as saved so a later close does not prompt again.
                             If (SavetoMelranex("SV")) = True Then
                                 Cancel = True
@@ -641,7 +635,7 @@ IRibbonExtensibility
                             Cancel = True
                         ElseIf savetoDoc = DialogResult.No Then
 
-                            ' No discards the changes: the active deck is marked as saved so the
+                            ' No discards the changes: the active document is marked as saved so the
                             ' host closes it without its own prompt.
                             Cancel = False
                             Application.ActiveDocument.Saved = True
