@@ -29,7 +29,7 @@ namespace EvlaVia
         {
            
              string LOC = "";
-            string f = "PFX_PASSWORD";
+            string pfxPassword = "PFX_PASSWORD";
             string UID = user;
             string FULLNAME = "";
             DBOperation.clsSQLDBOperation SQLDatabase = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
@@ -291,7 +291,7 @@ namespace EvlaVia
                 X509Certificate2 privatecertificate;
 
                 pfx = (byte[])dt.Rows[0]["PFXFILE"];
-                privatecertificate = ObjPDFSign.LoadCertificate(pfx, f);
+                privatecertificate = ObjPDFSign.LoadCertificate(pfx, pfxPassword);
                
                 ObjPDFSign.DigitalSignatureCertificate = privatecertificate;
                 ObjPDFSign.VisibleSignature = false;
