@@ -477,7 +477,7 @@ namespace RESTMelranex
                 {
                     var dr = dtSearch.Rows[i];
                     //11Aug25 validate folder ffid
-                    if (EvlaVia.Common.APIFileFolderRight(dr["FFID"].ToString().ToString(), EvlaVia.RIGHT.LIST, UserID))
+                    if (EvlaVia.Common.APIFileFolderRight(dr["FFID"].ToString(), EvlaVia.RIGHT.LIST, UserID))
                     {
                         RESTMelranex.ProfileSearchDetail objd = new ProfileSearchDetail();
                         objd.FFID = dr["FFID"].ToString();
@@ -534,7 +534,7 @@ namespace RESTMelranex
                     {
                         var dr = dsSearch.Tables[t].Rows[i];
                         //11Aug25 validate folder ffid
-                        if (EvlaVia.Common.APIFileFolderRight(dr["FFID"].ToString().ToString(), EvlaVia.RIGHT.LIST, UserID))
+                        if (EvlaVia.Common.APIFileFolderRight(dr["FFID"].ToString(), EvlaVia.RIGHT.LIST, UserID))
                         {
                             RESTMelranex.SearchDetail osearch = new SearchDetail();
                             osearch.FFID = dr["FFID"].ToString();
