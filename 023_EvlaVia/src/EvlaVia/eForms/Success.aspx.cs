@@ -45,7 +45,7 @@ namespace EvlaVia.eForms
 
                         if (strSubmissionString[0].ToString() == "1")
                         {
-                            if (URL.ToString().ToString().ToUpper(cl).StartsWith("HTTP") == false)
+                            if (URL.ToString().ToUpper(cl).StartsWith("HTTP") == false)
                             { URL = "http://" + URL; }
                             
                             ScriptManager.RegisterStartupScript(this, typeof(Page), "Alert", "openNewResponse('" + strSubmissionString[0].ToString() + "','" + HttpUtility.JavaScriptStringEncode(URL) + "','')", true);
