@@ -1326,7 +1326,7 @@ namespace EvlaVia
                     break;
 
                 case "TIReportListReport4":
-                    valstring = Request["Param2"].Trim().ToString().ToString();
+                    valstring = Request["Param2"].Trim().ToString();
                     props.Add("REPORTTYPE");
                     vals.Add(7);
                     props.Add("CONDITION");
