@@ -79,7 +79,7 @@ namespace RESTMelranex
         public FileFolders DV_FillFoldersFiles(string TokenID, string FFID, string UserID)
         {
             FileFolders FF = new FileFolders();
-            DataSet dt = new DataSet();
+            DataSet ds = new DataSet();
             ArrayList FFIDInCollection = new ArrayList();
             try
             {
@@ -124,36 +124,36 @@ namespace RESTMelranex
                 DataTable dtSecurity = new DataTable();
                 try
                 {
-                    dt = DB.storeProcedureDataset("FILLFOLDERFILES", arrParam, arrValue);
+                    ds = DB.storeProcedureDataset("FILLFOLDERFILES", arrParam, arrValue);
 
-                    dt.Tables[1].TableName = "SECURITY";
-                    dtSecurity = dt.Tables["SECURITY"].Copy();
+                    ds.Tables[1].TableName = "SECURITY";
+                    dtSecurity = ds.Tables["SECURITY"].Copy();
                 }
                 finally
                 {
                     DB.closeConnection();
                 }
 
-                if (dt.Tables[0].Rows.Count > 0)
+                if (ds.Tables[0].Rows.Count > 0)
                 {
                     List<FileFolderDetails> ListFileFolderDetails = new List<FileFolderDetails>();
-                    for (int i = 0; i < dt.Tables[0].Rows.Count; i++)
+                    for (int i = 0; i < ds.Tables[0].Rows.Count; i++)
                     {
-                        if (!FFIDInCollection.Contains(dt.Tables[0].Rows[i]["SEID"]))
+                        if (!FFIDInCollection.Contains(ds.Tables[0].Rows[i]["SEID"]))
                         {
                             #region Security Validation
                             DataRow[] r = null;
-                            r = dtSecurity.Select("SECURITYID='" + dt.Tables[0].Rows[i]["SEID"] + "'");
-                            if (!EvlaVia.Common.APIFileFolderRight_FillFileFolders(dt.Tables[0].Rows[i]["SEID"].ToString(), dt.Tables[0].Rows[i]["OWNERID"].ToString(), RIGHT.LIST, UserID, null, r))
+                            r = dtSecurity.Select("SECURITYID='" + ds.Tables[0].Rows[i]["SEID"] + "'");
+                            if (!EvlaVia.Common.APIFileFolderRight_FillFileFolders(ds.Tables[0].Rows[i]["SEID"].ToString(), ds.Tables[0].Rows[i]["OWNERID"].ToString(), RIGHT.LIST, UserID, null, r))
                             {
                                 continue;
                             }
-                            FFIDInCollection.Add(dt.Tables[0].Rows[i]["SEID"]);
+                            FFIDInCollection.Add(ds.Tables[0].Rows[i]["SEID"]);
                             #endregion
                         }
 
                         FileFolderDetails FFDetails = new FileFolderDetails();
-                        var item = dt.Tables[0].Rows[i];
+                        var item = ds.Tables[0].Rows[i];
                         FFDetails.FID = item["FFID"].ToString();
                         FFDetails.Name = item["FNAME"].ToString();
                         if (item["FFID"].ToString().StartsWith("FD"))
@@ -215,7 +215,7 @@ namespace RESTMelranex
         public FileFolders DV_GetCabinets(string TokenID, string UserID)
         {
             FileFolders FF = new FileFolders();
-            DataSet dt = new DataSet();
+            DataSet ds = new DataSet();
             ArrayList FFIDInCollection = new ArrayList();
             try
             {
@@ -246,36 +246,36 @@ namespace RESTMelranex
                 DataTable dtSecurity = new DataTable();
                 try
                 {
-                    dt = DB.storeProcedureDataset("SELECTDRFL", arrParam, arrValue);
+                    ds = DB.storeProcedureDataset("SELECTDRFL", arrParam, arrValue);
 
-                    dt.Tables[1].TableName = "SECURITY";
-                    dtSecurity = dt.Tables["SECURITY"].Copy();
+                    ds.Tables[1].TableName = "SECURITY";
+                    dtSecurity = ds.Tables["SECURITY"].Copy();
                 }
                 finally
                 {
                     DB.closeConnection();
                 }
 
-                if (dt.Tables[0].Rows.Count > 0)
+                if (ds.Tables[0].Rows.Count > 0)
                 {
                     List<FileFolderDetails> ListFileFolderDetails = new List<FileFolderDetails>();
-                    for (int i = 0; i < dt.Tables[0].Rows.Count; i++)
+                    for (int i = 0; i < ds.Tables[0].Rows.Count; i++)
                     {
-                        if (!FFIDInCollection.Contains(dt.Tables[0].Rows[i]["SEID"]))
+                        if (!FFIDInCollection.Contains(ds.Tables[0].Rows[i]["SEID"]))
                         {
                             #region Security Validation
                             DataRow[] r = null;
-                            r = dtSecurity.Select("SECURITYID='" + dt.Tables[0].Rows[i]["SEID"] + "'");
-                            if (!EvlaVia.Common.APIFileFolderRight_FillFileFolders(dt.Tables[0].Rows[i]["SEID"].ToString(), dt.Tables[0].Rows[i]["OWNERID"].ToString(), RIGHT.LIST, UserID, null, r))
+                            r = dtSecurity.Select("SECURITYID='" + ds.Tables[0].Rows[i]["SEID"] + "'");
+                            if (!EvlaVia.Common.APIFileFolderRight_FillFileFolders(ds.Tables[0].Rows[i]["SEID"].ToString(), ds.Tables[0].Rows[i]["OWNERID"].ToString(), RIGHT.LIST, UserID, null, r))
                             {
                                 continue;
                             }
-                            FFIDInCollection.Add(dt.Tables[0].Rows[i]["SEID"]);
+                            FFIDInCollection.Add(ds.Tables[0].Rows[i]["SEID"]);
                             #endregion
                         }
 
                         FileFolderDetails FFDetails = new FileFolderDetails();
-                        var item = dt.Tables[0].Rows[i];
+                        var item = ds.Tables[0].Rows[i];
                         FFDetails.FID = item["FOLDERID"].ToString();
                         FFDetails.Name = item["DFNAME"].ToString();
                         FFDetails.Icon = item["ICONID"].ToString();
@@ -318,7 +318,7 @@ namespace RESTMelranex
         public FileFolders DV_GetNotes(string TokenID, string FFID)
         {
             FileFolders FF = new FileFolders();
-            DataSet dt = new DataSet();
+            DataSet ds = new DataSet();
             try
             {
                 FileFolders FFNotes = new FileFolders();
@@ -405,7 +405,7 @@ namespace RESTMelranex
         public FileFolders DV_GetFileFolderFlag(string TokenID, string FFID)
         {
             FileFolders FF = new FileFolders();
-            DataSet dt = new DataSet();
+            DataSet ds = new DataSet();
             try
             {
                 if (!cacheExist(TokenID))
@@ -433,16 +433,16 @@ namespace RESTMelranex
                 arrParam.Add("FFID");
                 arrValue.Add(FFID);
 
-                dt = (DataSet)ExecuteStoreProcedureDV_Mobile_All(arrParam, arrValue, "DS");
-                if (dt.Tables[0].Rows.Count > 0)
+                ds = (DataSet)ExecuteStoreProcedureDV_Mobile_All(arrParam, arrValue, "DS");
+                if (ds.Tables[0].Rows.Count > 0)
                 {
                     List<FileFolderDetails> ListFileFolderDetails = new List<FileFolderDetails>();
 
-                    for (int i = 0; i < dt.Tables[0].Rows.Count; i++)
+                    for (int i = 0; i < ds.Tables[0].Rows.Count; i++)
                     {
                         FileFolderDetails FV = new FileFolderDetails();
 
-                        var item = dt.Tables[0].Rows[i];
+                        var item = ds.Tables[0].Rows[i];
                         FV.FlagID = item["FLAGID"].ToString();
                         FV.FlagName = item["FLGNAME"].ToString();
                         FV.FlagImageID = item["FLAGIMAGEID"].ToString();
@@ -484,7 +484,7 @@ namespace RESTMelranex
         public FileFolders DV_GetDefaultProfile(string TokenID, string FFID)
         {
             FileFolders FF = new FileFolders();
-            DataSet dt = new DataSet();
+            DataSet ds = new DataSet();
             try
             {
                 if (!cacheExist(TokenID))
@@ -512,28 +512,28 @@ namespace RESTMelranex
                 arrParam.Add("FFID");
                 arrValue.Add(FFID);
 
-                dt = (DataSet)ExecuteStoreProcedureDV_Mobile_All(arrParam, arrValue, "DS");
-                if (dt.Tables[0].Rows.Count > 0)
+                ds = (DataSet)ExecuteStoreProcedureDV_Mobile_All(arrParam, arrValue, "DS");
+                if (ds.Tables[0].Rows.Count > 0)
                 {
                     List<FileFolderDetails> ListFileFolderDetails = new List<FileFolderDetails>();
 
-                    for (int i = 0; i < dt.Tables[0].Rows.Count; i++)
+                    for (int i = 0; i < ds.Tables[0].Rows.Count; i++)
                     {
                         FileFolderDetails FV = new FileFolderDetails();
 
-                        var item = dt.Tables[0].Rows[i];
+                        var item = ds.Tables[0].Rows[i];
                         FV.ProfileID = item["PROFILEID"].ToString();
                         FV.DefaultProfile = (bool)item["DEFAULTPROFILE"] == true ? true : false;
                         FV.ProfileName = item["PROFILENAME"].ToString();
                         if ((bool)item["DEFAULTPROFILE"] == true)
                         {
                             List<Property> ListProperty = new List<Property>();
-                            for (int j = 0; j < dt.Tables[1].Rows.Count; j++)
+                            for (int j = 0; j < ds.Tables[1].Rows.Count; j++)
                             {
                                 Property p = new Property();
-                                p.Index = dt.Tables[1].Rows[j]["PROPERTYNAME"].ToString();
-                                p.IndexID = dt.Tables[1].Rows[j]["PROPERTYID"].ToString();
-                                p.IndexDataType = dt.Tables[1].Rows[j]["DATATYPE"].ToString();
+                                p.Index = ds.Tables[1].Rows[j]["PROPERTYNAME"].ToString();
+                                p.IndexID = ds.Tables[1].Rows[j]["PROPERTYID"].ToString();
+                                p.IndexDataType = ds.Tables[1].Rows[j]["DATATYPE"].ToString();
                                 ListProperty.Add(p);
                             }
 
