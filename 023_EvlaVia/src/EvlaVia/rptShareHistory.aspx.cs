@@ -263,7 +263,7 @@ namespace EvlaVia
                     char c = invalidChars[counter];
                     fileName = fileName.Replace(c.ToString(), "");
                 }
-                DataSet dt = new DataSet();
+                DataSet ds = new DataSet();
                 ArrayList parms = new ArrayList();
                 ArrayList parmsData = new ArrayList();
                 parms.Add("TOKENID");
@@ -271,7 +271,7 @@ namespace EvlaVia
                 objDB.OpenConnection();
                 try
                 {
-                    dt = objDB.storeProcedureDataset("SIGNREQUEST_SIGNCERTIFICATE", parms, parmsData);
+                    ds = objDB.storeProcedureDataset("SIGNREQUEST_SIGNCERTIFICATE", parms, parmsData);
                 }
                 finally
                 {
@@ -283,18 +283,18 @@ namespace EvlaVia
 
                 Report.Name = "Signature Certificate";
                 Report.PrintingSystem.ExportOptions.PrintPreview.DefaultFileName = fileName;
-                if (dt.Tables[0].Rows.Count > 0)
+                if (ds.Tables[0].Rows.Count > 0)
                 {
-                    Report.lbltknid.Text = dt.Tables[0].Rows[0]["TOKENID"].ToString();
-                    Report.XrBarCode2.Text = dt.Tables[0].Rows[0]["URL"].ToString();
-                    Report.lblsender.Text = dt.Tables[0].Rows[0]["USERNAME"].ToString();
-                    Report.lblcreated.Text = dt.Tables[0].Rows[0]["CREATEDDATE"].ToString();
-                    Report.lblCompleted.Text = dt.Tables[0].Rows[0]["LASTACTIVITYDATE"].ToString();
-                    if (dt.Tables[0].Rows[0]["EXPIRY"].ToString().ToUpper() == "TRUE")
+                    Report.lbltknid.Text = ds.Tables[0].Rows[0]["TOKENID"].ToString();
+                    Report.XrBarCode2.Text = ds.Tables[0].Rows[0]["URL"].ToString();
+                    Report.lblsender.Text = ds.Tables[0].Rows[0]["USERNAME"].ToString();
+                    Report.lblcreated.Text = ds.Tables[0].Rows[0]["CREATEDDATE"].ToString();
+                    Report.lblCompleted.Text = ds.Tables[0].Rows[0]["LASTACTIVITYDATE"].ToString();
+                    if (ds.Tables[0].Rows[0]["EXPIRY"].ToString().ToUpper() == "TRUE")
                     {
-                        Report.lblExpiry.Text = dt.Tables[0].Rows[0]["EXPIRYDATE"].ToString();
+                        Report.lblExpiry.Text = ds.Tables[0].Rows[0]["EXPIRYDATE"].ToString();
                     }
-                    if (dt.Tables[0].Rows[0]["REQPSWD"].ToString().ToUpper() == "TRUE")
+                    if (ds.Tables[0].Rows[0]["REQPSWD"].ToString().ToUpper() == "TRUE")
                     {
                         Report.lblAuth.Text = "Email + Password";
                     }
@@ -304,7 +304,7 @@ namespace EvlaVia
                     }
                 }
 
-                Report.DetailReport.DataSource = dt;
+                Report.DetailReport.DataSource = ds;
                 Report.DetailReport.DataMember = "Table1";
 
                 Report.XrTableCellFlNm.DataBindings.Add("Text", null, "Table1.FILENAME");
@@ -312,7 +312,7 @@ namespace EvlaVia
                 Report.XrTableCellPg.DataBindings.Add("Text", null, "Table1.PAGECOUNT");
 
 
-                Report.DetailReport1.DataSource = dt;
+                Report.DetailReport1.DataSource = ds;
                 Report.DetailReport1.DataMember = "Table2";
                 Report.XrTableCellSignerName.DataBindings.Add("Text", null, "Table2.RECIPIENTNAME");
                 Report.XrTableCellSignerEmail.DataBindings.Add("Text", null, "Table2.RECIPIENTEMAILID");
@@ -320,7 +320,7 @@ namespace EvlaVia
                 Report.XrTableCellSignerSignedOn.DataBindings.Add("Text", null, "Table2.SIGNEDON");
                 Report.XrLabelSubTokenID.DataBindings.Add("Text", null, "Table2.SUBTOKENID");
 
-                Report.DetailReport2.DataSource = dt;
+                Report.DetailReport2.DataSource = ds;
                 Report.DetailReport2.DataMember = "Table3";
                 Report.XrTableCellTimeStamp.DataBindings.Add("Text", null, "Table3.ACTIVITYDATE");
                 Report.XrTableCellActivity.DataBindings.Add("Text", null, "Table3.ACTIVITY");
