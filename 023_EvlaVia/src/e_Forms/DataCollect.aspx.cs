@@ -1045,7 +1045,7 @@ namespace e_Forms
 
                 clsSQLDBOperation dbObject = new clsSQLDBOperation(Common.GetConnStr());
 
-                System.Data.DataSet dt = new System.Data.DataSet();
+                System.Data.DataSet dsEFormData = new System.Data.DataSet();
                 var dtEFormList = new System.Data.DataTable();
                 ArrayList H_Propnames = new ArrayList();
                 ArrayList H_PropVals = new ArrayList();
@@ -1053,9 +1053,9 @@ namespace e_Forms
                 H_Propnames.Add("EFORMID");
                 H_PropVals.Add(strFormID);
 
-                dbObject.storeProcedureDataset("WEBEFORM_GETEFORMDATA", ref dt, H_Propnames, H_PropVals, null, null);
-                ds1.Tables.Add(dt.Tables[7].Copy());
-                ds1.Tables.Add(dt.Tables[9].Copy());
+                dbObject.storeProcedureDataset("WEBEFORM_GETEFORMDATA", ref dsEFormData, H_Propnames, H_PropVals, null, null);
+                ds1.Tables.Add(dsEFormData.Tables[7].Copy());
+                ds1.Tables.Add(dsEFormData.Tables[9].Copy());
                 dbObject.closeConnection();
 
             }
