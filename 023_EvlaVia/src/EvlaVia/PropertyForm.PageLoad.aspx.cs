@@ -696,19 +696,19 @@ namespace EvlaVia
                             string strSectionId = rowIns["SECTIONID"] == System.DBNull.Value ? "" : rowIns["SECTIONID"].ToString();
                             string strSectionName = rowIns["SECTIONNAME"].ToString();
                             string strDes = rowIns["SECDESCRIPTION"].ToString();
-                            int strColor = Convert.ToInt32(rowIns["COLORNO"]);
+                            int intColor = Convert.ToInt32(rowIns["COLORNO"]);
                             string strTrans = rowIns["TRANSTYPE"].ToString();
-                            bool strDef = Convert.ToBoolean(rowIns["DEFAULTSECTION"]);
+                            bool blnDef = Convert.ToBoolean(rowIns["DEFAULTSECTION"]);
 
                             row = section.NewRow();
                             row["SECTIONID"] = strSectionId;
                             row["SECTIONNAME"] = strSectionName;
                             row["SECDESCRIPTION"] = strDes;
                             row["COLOR"] = "";
-                            row["COLORNO"] = strColor;
+                            row["COLORNO"] = intColor;
                             row["TRANSTYPE"] = strTrans == "X" ? "E" : strTrans;
                             row["ORDERINDEX"] = Convert.ToInt32(rowIndex);
-                            row["DEFAULTSECTION"] = strDef;
+                            row["DEFAULTSECTION"] = blnDef;
                             section.Rows.RemoveAt(Convert.ToInt32(rowIndex) - 1);
                             section.AcceptChanges();
                             section.Rows.InsertAt(row, Convert.ToInt32(rowIndex));
@@ -749,19 +749,19 @@ namespace EvlaVia
                             string strSectionId = rowUp["SECTIONID"] == System.DBNull.Value ? "" : rowUp["SECTIONID"].ToString();
                             string strSectionName = rowUp["SECTIONNAME"].ToString();
                             string strDes = rowUp["SECDESCRIPTION"].ToString();
-                            int strColor = Convert.ToInt32(rowUp["COLORNO"]);
+                            int intColor = Convert.ToInt32(rowUp["COLORNO"]);
                             string strTrans = rowUp["TRANSTYPE"].ToString();
-                            bool strDef = Convert.ToBoolean(rowUp["DEFAULTSECTION"]);
+                            bool blnDef = Convert.ToBoolean(rowUp["DEFAULTSECTION"]);
 
                             row = section.NewRow();
                             row["SECTIONID"] = strSectionId;
                             row["SECTIONNAME"] = strSectionName;
                             row["SECDESCRIPTION"] = strDes;
                             row["COLOR"] = "";
-                            row["COLORNO"] = strColor;
+                            row["COLORNO"] = intColor;
                             row["TRANSTYPE"] = strTrans == "X" ? "E" : strTrans;
                             row["ORDERINDEX"] = Convert.ToInt32(rowIndex) + 1;
-                            row["DEFAULTSECTION"] = strDef;
+                            row["DEFAULTSECTION"] = blnDef;
                             section.Rows.RemoveAt(Convert.ToInt32(rowIndex));
                             section.AcceptChanges();
                             section.Rows.InsertAt(row, Convert.ToInt32(rowIndex) + 1);
