@@ -1000,12 +1000,12 @@ namespace EvlaVia
                 DataTable dtRecordSeries;
                 DataTable dt;
                 int strMonth, strDay;
-                int strDuration;
+                int intDuration;
                 string strYearLabel;
                 string DurationType;
                 dtRecordSeries = (DataTable)ViewState["dtRecordSeries"];
 
-                strDuration = (int)(decimal)dtRecordSeries.Rows[0]["DURATION"];
+                intDuration = (int)(decimal)dtRecordSeries.Rows[0]["DURATION"];
                 strYearLabel = (string)dtRecordSeries.Rows[0]["YEARLABEL"];
                 DurationType = (int)(decimal)dtRecordSeries.Rows[0]["DURATIONTYPE"] + "";
                 lblBaseDate.Text = (string)dtRecordSeries.Rows[0]["BASEDATELABEL"];
@@ -1027,34 +1027,34 @@ namespace EvlaVia
                     {
                         case "1":
                             //Days
-                            dispdate = basedt.AddDays(strDuration);
+                            dispdate = basedt.AddDays(intDuration);
                             txtDispDate.Text = dispdate.ToShortDateString();
                             txtDispDate.DataBind();
                             dtBaseDate.Enabled = true;
                             return;
                         case "2":
                             //Month
-                            dispdate = basedt.AddMonths(strDuration);
+                            dispdate = basedt.AddMonths(intDuration);
                             txtDispDate.Text = dispdate.ToShortDateString();
                             txtDispDate.DataBind();
                             dtBaseDate.Enabled = true;
                             return;
                         case "3":
                             //Calendar Years
-                            dispdate = new DateTime(basedt.Year + (strDuration), 12, 31);
+                            dispdate = new DateTime(basedt.Year + (intDuration), 12, 31);
                             txtDispDate.Text = dispdate.ToShortDateString();
                             txtDispDate.DataBind();
                             dtBaseDate.Enabled = true;
                             return;
                         case "4":
                             //Years
-                            dispdate = basedt.AddYears(strDuration);
+                            dispdate = basedt.AddYears(intDuration);
                             txtDispDate.Text = dispdate.ToShortDateString();
                             txtDispDate.DataBind();
                             dtBaseDate.Enabled = true;
                             return;
                         default:
-                            dt = objDB.cmdDataTable("SELECT MONTH(STARTDATE) AS MONTH,DAY(STARTDATE) AS DAY FROM RTNYEARTYPE WHERE YEARTYPEID=" + strDuration);
+                            dt = objDB.cmdDataTable("SELECT MONTH(STARTDATE) AS MONTH,DAY(STARTDATE) AS DAY FROM RTNYEARTYPE WHERE YEARTYPEID=" + intDuration);
                             if (dt.Rows[0]["MONTH"] == DBNull.Value)
                                 return;
                             break;
@@ -1065,21 +1065,21 @@ namespace EvlaVia
 
                     if (basedt.Month > (strMonth - 1))
                     {
-                        dispdate = new DateTime(basedt.Year + (strDuration + 1), strMonth, strDay);
+                        dispdate = new DateTime(basedt.Year + (intDuration + 1), strMonth, strDay);
                         txtDispDate.Text = dispdate.ToShortDateString();
                         txtDispDate.DataBind();
                         dtBaseDate.Enabled = true;
                     }
                     else if (basedt.Month < (strMonth - 1))
                     {
-                        dispdate = new DateTime(basedt.Year + (strDuration), strMonth, strDay);
+                        dispdate = new DateTime(basedt.Year + (intDuration), strMonth, strDay);
                         txtDispDate.Text = dispdate.ToShortDateString();
                         txtDispDate.DataBind();
                         dtBaseDate.Enabled = true;
                     }
                     else if (basedt.Month == (strMonth - 1))
                     {
-                        dispdate = new DateTime(basedt.Year + (strDuration), strMonth, strDay);
+                        dispdate = new DateTime(basedt.Year + (intDuration), strMonth, strDay);
                         txtDispDate.Text = dispdate.ToShortDateString();
                         txtDispDate.DataBind();
                         dtBaseDate.Enabled = true;
