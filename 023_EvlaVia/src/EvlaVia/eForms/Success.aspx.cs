@@ -77,15 +77,15 @@ namespace EvlaVia.eForms
 
                                     createDIV.InnerHtml = Server.HtmlDecode(stThemeData);
                                     idSubmitFrm_Cont.Controls.Add(createDIV);
-                                    int strIndexBT = stThemeData.LastIndexOf(".clsBtn {background: ") + (".clsBtn {background: ").Length + 1;
-                                    int strIndexBG = stThemeData.LastIndexOf("form-background=") + ("form-background=").Length + 1;
-                                    if (stThemeData.LastIndexOf(".clsBtn {background: ") >= 0 && strIndexBT + 7 <= stThemeData.Length)
+                                    int intIndexBT = stThemeData.LastIndexOf(".clsBtn {background: ") + (".clsBtn {background: ").Length + 1;
+                                    int intIndexBG = stThemeData.LastIndexOf("form-background=") + ("form-background=").Length + 1;
+                                    if (stThemeData.LastIndexOf(".clsBtn {background: ") >= 0 && intIndexBT + 7 <= stThemeData.Length)
                                     {
-                                        strButtonColor = stThemeData.Substring(strIndexBT, 7);
+                                        strButtonColor = stThemeData.Substring(intIndexBT, 7);
                                     }
-                                    if (stThemeData.LastIndexOf("form-background=") >= 0 && strIndexBG + 6 <= stThemeData.Length)
+                                    if (stThemeData.LastIndexOf("form-background=") >= 0 && intIndexBG + 6 <= stThemeData.Length)
                                     {
-                                        strBackGroundColor = stThemeData.Substring(strIndexBG, 6);
+                                        strBackGroundColor = stThemeData.Substring(intIndexBG, 6);
                                     }
 
                                 }
