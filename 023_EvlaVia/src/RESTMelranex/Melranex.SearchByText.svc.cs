@@ -86,29 +86,29 @@ namespace RESTMelranex
                 strSearchTextPib = strSearchKeywordSQL.Replace("'", "''").Trim();
                 strKeyword_SQL = strSearchKeywordSQL.Trim().Replace("?", "_");
                 strKeyword_SQL = strKeyword_SQL.Replace("'", "''");
-                int strIndexOf;
+                int intIndexOf;
                 string strExtractedString;
                 switch (stroption)
                 {
                     case "1":
                         if (strKeyword_SQL.Length >= 4000)
                         {
-                            strIndexOf = 0;
+                            intIndexOf = 0;
                             strExtractedString = "";
                             while (strKeyword_SQL != "")
                             {
                                 if (strKeyword_SQL.Length >= 4000)
                                 {
-                                    strIndexOf = strKeyword_SQL.Substring(0, 4000).LastIndexOf(" OR ");
+                                    intIndexOf = strKeyword_SQL.Substring(0, 4000).LastIndexOf(" OR ");
                                 }
                                 else
                                 {
-                                    strIndexOf = strKeyword_SQL.LastIndexOf(" OR ");
+                                    intIndexOf = strKeyword_SQL.LastIndexOf(" OR ");
                                 }
 
-                                if (strIndexOf != -1)
+                                if (intIndexOf != -1)
                                 {
-                                    strExtractedString = strKeyword_SQL.Substring(0, strIndexOf);
+                                    strExtractedString = strKeyword_SQL.Substring(0, intIndexOf);
                                 }
                                 else
                                 {
@@ -127,15 +127,15 @@ namespace RESTMelranex
                                 {
                                     strStoredProcedureString = "(" + strStoredProcedureString + " OR (CONTAINS (F.DOCUMENT, '" + strExtractedString + "')))";
                                 }
-                                if (strIndexOf != 1 )
+                                if (intIndexOf != 1 )
                                 {
-                                    if (strIndexOf == -1)
+                                    if (intIndexOf == -1)
                                     {
                                         strKeyword_SQL = "";
                                     }
                                     else
                                     {
-                                        strKeyword_SQL = strKeyword_SQL.Remove(0, strIndexOf).Trim();
+                                        strKeyword_SQL = strKeyword_SQL.Remove(0, intIndexOf).Trim();
                                     }
                                 }
                                 else
