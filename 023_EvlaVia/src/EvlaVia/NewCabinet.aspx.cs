@@ -241,20 +241,20 @@ namespace EvlaVia
                         string color = TempPost[3];
                         string rowindex = TempPost[4];
                         string defval = TempPost[5];
-                        DataTable dsSection = new DataTable();
+                        DataTable dtSection = new DataTable();
                         if (Session["dtSection"] != null)
                         {
-                            dsSection = (DataTable)Session["dtSection"];
+                            dtSection = (DataTable)Session["dtSection"];
                             if (mode == "N")
                             {
-                                DataRow dr = dsSection.NewRow();
+                                DataRow dr = dtSection.NewRow();
                                 dr["SECTIONNAME"] = name;
                                 dr["SECDESCRIPTION"] = desc;
                                 dr["COLOR"] = "";
                                 dr["COLORNO"] = Convert.ToInt32(color);
-                                dr["ORDERINDEX"] = dsSection.Rows.Count + 1;
+                                dr["ORDERINDEX"] = dtSection.Rows.Count + 1;
                                 dr["DEFAULTSECTION"] = false;
-                                dsSection.Rows.Add(dr);
+                                dtSection.Rows.Add(dr);
                                 Session["SECTIONORDER"] = Convert.ToInt16(Session["SECTIONORDER"]) + 1;
                                 if (Convert.ToInt16(Session["SECTIONORDER"]) >= 14)
                                 {
@@ -263,13 +263,13 @@ namespace EvlaVia
                             }
                             else if (mode == "E")
                             {
-                                DataRow dr = dsSection.Rows[Convert.ToInt32(rowindex)];
+                                DataRow dr = dtSection.Rows[Convert.ToInt32(rowindex)];
                                 dr["SECTIONNAME"] = name;
                                 dr["SECDESCRIPTION"] = desc;
                                 dr["COLORNO"] = Convert.ToInt32(color);
-                                dsSection.AcceptChanges();
+                                dtSection.AcceptChanges();
                             }
-                            gvSection.DataSource = (DataTable)dsSection;
+                            gvSection.DataSource = (DataTable)dtSection;
                             gvSection.DataBind();
                             if (gvSection.VisibleRowCount > 1)
                             {
@@ -1022,17 +1022,17 @@ namespace EvlaVia
         //To Remove a section
         protected void cmdRemoveSection_Click( object sender, System.EventArgs e )
         {
-            DataTable dsSection = new DataTable();
+            DataTable dtSection = new DataTable();
             try
             {
                 if ( Session["dtSection"] != null )
                 {
-                    dsSection = (DataTable)Session["dtSection"];
-                    if ( dsSection.Rows.Count > 0 )
+                    dtSection = (DataTable)Session["dtSection"];
+                    if ( dtSection.Rows.Count > 0 )
                     {
-                        dsSection.Rows[gvSection.FocusedRowIndex].Delete();
-                        dsSection.AcceptChanges();
-                        gvSection.DataSource = dsSection;
+                        dtSection.Rows[gvSection.FocusedRowIndex].Delete();
+                        dtSection.AcceptChanges();
+                        gvSection.DataSource = dtSection;
                         gvSection.DataBind();
                         if(( gvSection.VisibleRowCount <= 1 ))
                         {
@@ -1062,18 +1062,18 @@ namespace EvlaVia
         //To remove the complete Sections
         protected void cmdRemAllSec_Click( object sender, System.EventArgs e )
         {
-            DataTable dsSection = new DataTable();
+            DataTable dtSection = new DataTable();
             try
             {
                 if ( Session["dtSection"] != null )
                 {
-                    dsSection = (DataTable)Session["dtSection"];
-                    for ( int i = 0; i <= ( dsSection.Rows.Count - 1 ); i++ )
+                    dtSection = (DataTable)Session["dtSection"];
+                    for ( int i = 0; i <= ( dtSection.Rows.Count - 1 ); i++ )
                     {
-                        dsSection.Rows[i].Delete();
+                        dtSection.Rows[i].Delete();
                     }
-                    dsSection.AcceptChanges();
-                    gvSection.DataSource = dsSection;
+                    dtSection.AcceptChanges();
+                    gvSection.DataSource = dtSection;
                     gvSection.DataBind();
                     cmdUpSec.ClientEnabled = false;
                     cmdDownSec.ClientEnabled = false;
@@ -1093,33 +1093,33 @@ namespace EvlaVia
             try
             {
                 if ( gvSection.VisibleRowCount <= 0 ) return;
-                DataTable dsSection = new DataTable();
+                DataTable dtSection = new DataTable();
                 if ( Session["dtSection"] != null )
                 {
-                    dsSection = (DataTable)Session["dtSection"];
-                    DataRow drTemp = dsSection.Rows[gvSection.FocusedRowIndex];
-                    DataRow _dr = dsSection.Rows[gvSection.FocusedRowIndex - 1];
+                    dtSection = (DataTable)Session["dtSection"];
+                    DataRow drTemp = dtSection.Rows[gvSection.FocusedRowIndex];
+                    DataRow _dr = dtSection.Rows[gvSection.FocusedRowIndex - 1];
                     DataRow t;
                     string SECNAME = _dr["SECTIONNAME"].ToString();
                     string SECDESC = _dr["SECDESCRIPTION"].ToString();
                     int secColor = Convert.ToInt32( _dr["COLORNO"] );
                     bool defSec = Convert.ToBoolean( _dr["DEFAULTSECTION"] );
-                    t = dsSection.NewRow();
+                    t = dtSection.NewRow();
                     t["SECTIONNAME"] = SECNAME;
                     t["SECDESCRIPTION"] = SECDESC;
                     t["COLOR"] = "";
                     t["COLORNO"] = secColor;
                     t["ORDERINDEX"] = gvSection.FocusedRowIndex;
                     t["DEFAULTSECTION"] = defSec;
-                    dsSection.Rows.RemoveAt(gvSection.FocusedRowIndex - 1);
-                    dsSection.AcceptChanges();
-                    dsSection.Rows.InsertAt( t, gvSection.FocusedRowIndex);
-                    dsSection.AcceptChanges();
-                    for ( int i = 0; i <= ( dsSection.Rows.Count - 1 ); i++ )
+                    dtSection.Rows.RemoveAt(gvSection.FocusedRowIndex - 1);
+                    dtSection.AcceptChanges();
+                    dtSection.Rows.InsertAt( t, gvSection.FocusedRowIndex);
+                    dtSection.AcceptChanges();
+                    for ( int i = 0; i <= ( dtSection.Rows.Count - 1 ); i++ )
                     {
-                        dsSection.Rows[i]["ORDERINDEX"] = i + 1;
+                        dtSection.Rows[i]["ORDERINDEX"] = i + 1;
                     }
-                    gvSection.DataSource = dsSection;
+                    gvSection.DataSource = dtSection;
                     gvSection.DataBind();
                     gvSection.FocusedRowIndex = gvSection.FocusedRowIndex - 1;
                 }
@@ -1135,32 +1135,32 @@ namespace EvlaVia
             try
             {
                 if ( gvSection.VisibleRowCount <= 0 ) return;
-                DataTable dsSection = new DataTable();
+                DataTable dtSection = new DataTable();
                 if ( Session["dtSection"] != null )
                 {
-                    dsSection = (DataTable)Session["dtSection"];
-                    DataRow tempDr = dsSection.Rows[gvSection.FocusedRowIndex];
+                    dtSection = (DataTable)Session["dtSection"];
+                    DataRow tempDr = dtSection.Rows[gvSection.FocusedRowIndex];
                     DataRow tempRow;
                     string SECNAME = tempDr["SECTIONNAME"].ToString();
                     string SECDESC = tempDr["SECDESCRIPTION"].ToString();
                     int secColor = Convert.ToInt32( tempDr["COLORNO"] );
                     bool defSec = Convert.ToBoolean( tempDr["DEFAULTSECTION"] );
-                    tempRow = dsSection.NewRow();
+                    tempRow = dtSection.NewRow();
                     tempRow["SECTIONNAME"] = SECNAME;
                     tempRow["SECDESCRIPTION"] = SECDESC;
                     tempRow["COLOR"] = "";
                     tempRow["COLORNO"] = secColor;
                     tempRow["ORDERINDEX"] = gvSection.FocusedRowIndex + 1;
                     tempRow["DEFAULTSECTION"] = defSec;
-                    dsSection.Rows.RemoveAt(gvSection.FocusedRowIndex);
-                    dsSection.AcceptChanges();
-                    dsSection.Rows.InsertAt( tempRow, gvSection.FocusedRowIndex + 1);
-                    dsSection.AcceptChanges();
-                    for ( int i = 0; i <= ( dsSection.Rows.Count - 1 ); i++ )
+                    dtSection.Rows.RemoveAt(gvSection.FocusedRowIndex);
+                    dtSection.AcceptChanges();
+                    dtSection.Rows.InsertAt( tempRow, gvSection.FocusedRowIndex + 1);
+                    dtSection.AcceptChanges();
+                    for ( int i = 0; i <= ( dtSection.Rows.Count - 1 ); i++ )
                     {
-                        dsSection.Rows[i]["ORDERINDEX"] = i + 1;
+                        dtSection.Rows[i]["ORDERINDEX"] = i + 1;
                     }
-                    gvSection.DataSource = dsSection;
+                    gvSection.DataSource = dtSection;
                     gvSection.DataBind();
                     gvSection.FocusedRowIndex = Convert.ToInt32( gvSection.FocusedRowIndex ) + 1;
                 }
