@@ -269,7 +269,7 @@ namespace EvlaVia
                                 dr["COLORNO"] = Convert.ToInt32(color);
                                 dtSection.AcceptChanges();
                             }
-                            gvSection.DataSource = (DataTable)dtSection;
+                            gvSection.DataSource = dtSection;
                             gvSection.DataBind();
                             if (gvSection.VisibleRowCount > 1)
                             {
