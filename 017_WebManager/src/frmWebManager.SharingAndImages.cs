@@ -151,7 +151,7 @@ namespace WebManager
                     FileStream fs = new FileStream((Program.appPath + localfile), FileMode.Create, FileAccess.ReadWrite);
                     byte[] bytes = ms.ToArray();
 
-                    fs.Write(bytes, 0, (int)bytes.Length);
+                    fs.Write(bytes, 0, bytes.Length);
                     fs.Close();
                 }
                 catch (Exception Ex)
@@ -221,7 +221,7 @@ namespace WebManager
                         FileStream fs = new FileStream((Program.appPath + "\\images\\loginform-background.png"), FileMode.Create, FileAccess.ReadWrite);
                         byte[] bytes = ms.ToArray();
 
-                        fs.Write(bytes, 0, (int)bytes.Length);
+                        fs.Write(bytes, 0, bytes.Length);
                         fs.Close();
                     }
                     catch (Exception Ex)
