@@ -889,7 +889,7 @@ namespace EvlaVia
                 #region "Subfolder"
                 if (blnSubFolder == true)
                 {
-                    container = (DataTable)objDBOperation.cmdDataTable("SELECT FOLDERID,FOLDERNAME FROM FOLDERSTRUCTURE WHERE FOLDERHEADER ='" + SqlEscape(strObjID) + "'");
+                    container = objDBOperation.cmdDataTable("SELECT FOLDERID,FOLDERNAME FROM FOLDERSTRUCTURE WHERE FOLDERHEADER ='" + SqlEscape(strObjID) + "'");
                     for (int i = 0; i <= container.Rows.Count - 1; i++)
                     {
                         GetFolderFile(container.Rows[i]["FOLDERID"].ToString(), intPara, blnSubFolder, UserID, FileFolderName, FileSize, FilePageCount, VersionNotes, blnCreateVersion, blnKeepCheckoutFile, Notes, SectionID, FlagID, WFID, NotifyOwner, NotifyUser, NotifyUserList);
