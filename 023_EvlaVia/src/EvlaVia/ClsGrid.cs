@@ -3014,7 +3014,7 @@ namespace EvlaVia
                     dr["NOTES"] = dsDocs.Tables[0].Rows[i]["NOTES"];
                     dr["LINKTO"] = dsDocs.Tables[0].Rows[i]["LINKTO"];
                     if (dsDocs.Tables[0].Rows[i]["THUMBNAIL"] == DBNull.Value)
-                        dr["THUMBNAIL"] = (Image)null;
+                        dr["THUMBNAIL"] = null;
                     else
                         dr["THUMBNAIL"] = dsDocs.Tables[0].Rows[i]["THUMBNAIL"];
                     if (dsDocs.Tables[0].Rows[i]["PAGECOUNTS"].ToString() != "0" &&
