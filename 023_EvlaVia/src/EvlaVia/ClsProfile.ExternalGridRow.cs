@@ -677,7 +677,7 @@ namespace EvlaVia
 										int repf = 0;
 										if (Convert.ToInt16(strf) > 0)
 										{
-											repf = (int)Convert.ToInt16(strf);
+											repf = Convert.ToInt16(strf);
 										}
 
 										for (int p = 0; p <= repf - 1; p++)
@@ -697,7 +697,7 @@ namespace EvlaVia
 										int repd = 0;
 										if (Convert.ToInt16(strd) > 0)
 										{
-											repd = (int)Convert.ToInt16(strd);
+											repd = Convert.ToInt16(strd);
 										}
 
 										for (int p = 0; p <= repd - 1; p++)
@@ -722,7 +722,7 @@ namespace EvlaVia
 									{
 										string curr = mskprp[1];
 										string dec = mskprp[2].Replace("M", "");
-										string decval = new String('9', (int)Convert.ToInt16(dec));
+										string decval = new String('9', Convert.ToInt16(dec));
 
 										string tmp = mskprp[0].Replace("C", "");
 										if (tmp == "0")
@@ -731,8 +731,8 @@ namespace EvlaVia
 										}
 										else
 										{
-											string floatval = new String('9', (int)Convert.ToInt16(tmp));
-											string floatval2 = new String('0', (int)Convert.ToInt16(tmp));
+											string floatval = new String('9', Convert.ToInt16(tmp));
+											string floatval2 = new String('0', Convert.ToInt16(tmp));
 											maskval = curr + "<0.." + decval + ">.<" + floatval2 + ".." + floatval + ">";
 										}
 									}
@@ -750,11 +750,11 @@ namespace EvlaVia
 									if (mskprp.Length == 2)
 									{
 										string dec = mskprp[1].Replace("M", "");
-										string decval = new String('9', (int)Convert.ToInt16(dec));
+										string decval = new String('9', Convert.ToInt16(dec));
 
 										string tmp = mskprp[0].Replace("P", "");
-										string floatval = new String('9', (int)Convert.ToInt16(tmp));
-										string floatval2 = new String('0', (int)Convert.ToInt16(tmp));
+										string floatval = new String('9', Convert.ToInt16(tmp));
+										string floatval2 = new String('0', Convert.ToInt16(tmp));
 
 										maskval = "<0.." + decval + ">.<" + floatval2 + ".." + floatval + ">%";
 									}
