@@ -477,7 +477,7 @@ namespace EvlaVia
                 DB = new clsSQLDBOperation(Common.GetConnStr());
                 DB.OpenConnection();
 
-                DS = (DataSet)DB.storeProcedureDataset("SELECTDRFL", alNames, alValues, "FOLDERST", null, null, null);
+                DS = DB.storeProcedureDataset("SELECTDRFL", alNames, alValues, "FOLDERST", null, null, null);
                 // The procedure returns the folder rows first and the security rows second; the
                 // second table is renamed so it can be found by name, and a copy is taken so the
                 // loop reads from a table owned by the using block.
@@ -605,7 +605,7 @@ namespace EvlaVia
                 DB = new clsSQLDBOperation(Common.GetConnStr());
                 DB.OpenConnection();
 
-                DS = (System.Data.DataSet)DB.storeProcedureDataset("FILLFOLDERFILES_EXTERNAL", alNames, alValues, "FOLDERST", null, null, null);
+                DS = DB.storeProcedureDataset("FILLFOLDERFILES_EXTERNAL", alNames, alValues, "FOLDERST", null, null, null);
 
                 NodesToBeAdded = new Dictionary<string, Dictionary<string, string>>();
                 for (int i = 0; i < DS.Tables["FOLDERST"].Rows.Count; i++)
@@ -679,7 +679,7 @@ namespace EvlaVia
                 DB = new clsSQLDBOperation(Common.GetConnStr());
                 DB.OpenConnection();
 
-                DS = (DataSet)DB.storeProcedureDataset("SELECTDRFL", alNames, alValues, "FOLDERST", null, null, null);
+                DS = DB.storeProcedureDataset("SELECTDRFL", alNames, alValues, "FOLDERST", null, null, null);
                 DS.Tables[1].TableName = "SECURITY";
                 using (DataTable FolderSecurity = DS.Tables["SECURITY"].Copy())
                 {
@@ -783,7 +783,7 @@ namespace EvlaVia
                 DB = new clsSQLDBOperation(Common.GetConnStr());
                 DB.OpenConnection();
 
-                DS = (System.Data.DataSet)DB.storeProcedureDataset("FILLFOLDERFILES_EXTERNAL", alNames, alValues, "FOLDERST", null, null, null);
+                DS = DB.storeProcedureDataset("FILLFOLDERFILES_EXTERNAL", alNames, alValues, "FOLDERST", null, null, null);
 
                 NodesToBeAdded = new Dictionary<string, Dictionary<string, string>>();
                 for (int i = 0; i < DS.Tables[0].Rows.Count; i++)
