@@ -231,7 +231,7 @@ namespace EvlaVia {
                         return;
                     }
 
-                    SetGridColumnWidth(GrdResize.GetRowValues(i, "COLUMNNAME").ToString(), (int)int.Parse(txtColumnSize.Text));
+                    SetGridColumnWidth(GrdResize.GetRowValues(i, "COLUMNNAME").ToString(), int.Parse(txtColumnSize.Text));
                 }
 
                 // Runs only after every row's width has been stored.
