@@ -199,7 +199,7 @@ namespace EvlaVia
                             chkConsolidatedEmail.Checked = emailjobconfig.IsConsolidatedEmail;
                             DateTime tm = new DateTime();
                             string[] timeconcat = emailjobconfig.EmailResendTime.ToString().Split(':');
-                            TimeSpan timeToAdd = new TimeSpan((int)Convert.ToInt16(timeconcat[0]), (int)Convert.ToInt16(timeconcat[1]), 0);
+                            TimeSpan timeToAdd = new TimeSpan(Convert.ToInt16(timeconcat[0]), Convert.ToInt16(timeconcat[1]), 0);
                             tmTime.DateTime = tm.Date + timeToAdd;
                             cmbAmPm.SelectedIndex = (int)emailjobconfig.TimeFormat;
 
