@@ -17,7 +17,7 @@ namespace EvlaVia
 {
     public partial class ExternalUsersList : System.Web.UI.Page
     {
-        int intSaveMode = (int)clsUtility.USR_ADD_MODE;
+        int intSaveMode = clsUtility.USR_ADD_MODE;
         DataTable dtFolderList;
         CultureInfo Cl_En = new CultureInfo("en-US", true);
         private clsSQLDBOperation DB;
@@ -56,14 +56,14 @@ namespace EvlaVia
 
                         switch (intSaveMode)
                         {
-                            case (int)clsUtility.USR_ADD_MODE:
+                            case clsUtility.USR_ADD_MODE:
                                 {
                                     btnChangePswd.ClientVisible = false;
                                     btnReset.ClientVisible = false;
                                     ViewState["intSaveMode"] = intSaveMode;
                                     break;
                                 }
-                            case (int)clsUtility.USR_MOD_MODE:
+                            case clsUtility.USR_MOD_MODE:
                                 {
                                     lblConPswd.ClientVisible = false;
                                     btnChangePswd.ClientVisible = true;
@@ -159,7 +159,7 @@ namespace EvlaVia
                                 txtUser.Focus();
                                 return;
                             }
-                            if (intSaveMode == (int)clsUtility.USR_ADD_MODE)
+                            if (intSaveMode == clsUtility.USR_ADD_MODE)
                             {
                                 if (txtPswd.Text.Trim().ToString() == "")
                                 {
@@ -219,7 +219,7 @@ namespace EvlaVia
                             UserName = txtUser.Text.Trim();
                             string strpswd = txtPswd.Text;
 
-                            if (intSaveMode == (int)clsUtility.USR_ADD_MODE)
+                            if (intSaveMode == clsUtility.USR_ADD_MODE)
                             {
                                 struid = "0";
 
@@ -239,7 +239,7 @@ namespace EvlaVia
                                 }
 
                             }
-                            else if (intSaveMode == (int)clsUtility.USR_MOD_MODE)
+                            else if (intSaveMode == clsUtility.USR_MOD_MODE)
                             {
                                 struid = (string)Session["struid"];
 
@@ -670,7 +670,7 @@ namespace EvlaVia
                 dtFolderList.Columns["FOLDERNAME"].Caption = Resources.Resource.clsGrid_Cap_FName;
 
                 arrparam.Add("UID");
-                if (intSaveMode == (int)clsUtility.USR_ADD_MODE)
+                if (intSaveMode == clsUtility.USR_ADD_MODE)
                 {
                     Arrval.Add(0);
                 }
