@@ -694,7 +694,7 @@ namespace EvlaVia
             try
             {
                 objDB.OpenConnection();
-                string OwnerID = ((object)objDB.cmdExecuteScalar("SELECT OWNERID FROM CONTAINER WHERE FILEID='" + SqlText(FileID.Substring(0, 10)) + "'", false)).ToString();
+                string OwnerID = (objDB.cmdExecuteScalar("SELECT OWNERID FROM CONTAINER WHERE FILEID='" + SqlText(FileID.Substring(0, 10)) + "'", false)).ToString();
                 if (OwnerID == UID) return "T";
                 else
                     return "F";
@@ -720,7 +720,7 @@ namespace EvlaVia
                 objDB.OpenConnection();
                 if (Common.FileFolderRight(FileID, RIGHT.UNDOCHECKOUT, null) == false)
                 {
-                    string Lockedby = ((object)objDB.cmdExecuteScalar("SELECT OWNERID FROM CONTAINER WHERE FILEID='" + SqlText(FileID) + "'", false)).ToString();
+                    string Lockedby = (objDB.cmdExecuteScalar("SELECT OWNERID FROM CONTAINER WHERE FILEID='" + SqlText(FileID) + "'", false)).ToString();
                     if (Lockedby == clsAppSetting.ApplicationSetting.UserID)
                     {
                         return Resources.messages.A49;
@@ -994,13 +994,13 @@ namespace EvlaVia
                 objDB.OpenConnection();
                 if (FFID.StartsWith("FL"))
                 {
-                    PROFID = ((object)objDB.cmdExecuteScalar("SELECT PROFID FROM CONTAINER WHERE FILEID='" + SqlText(FFID) + "'", false)).ToString();
-                    WFINSTANCEID = ((object)objDB.cmdExecuteScalar("SELECT WFINSTANCEID FROM CONTAINER WHERE FILEID='" + SqlText(FFID) + "'", false)).ToString();
+                    PROFID = (objDB.cmdExecuteScalar("SELECT PROFID FROM CONTAINER WHERE FILEID='" + SqlText(FFID) + "'", false)).ToString();
+                    WFINSTANCEID = (objDB.cmdExecuteScalar("SELECT WFINSTANCEID FROM CONTAINER WHERE FILEID='" + SqlText(FFID) + "'", false)).ToString();
                 }
                 else
                 {
-                    PROFID = ((object)objDB.cmdExecuteScalar("SELECT PROFID FROM FOLDERSTRUCTURE WHERE FOLDERID='" + SqlText(FFID) + "'", false)).ToString();
-                    WFINSTANCEID = ((object)objDB.cmdExecuteScalar("SELECT WFINSTANCEID FROM FOLDERSTRUCTURE WHERE FOLDERID='" + SqlText(FFID) + "'", false)).ToString();
+                    PROFID = (objDB.cmdExecuteScalar("SELECT PROFID FROM FOLDERSTRUCTURE WHERE FOLDERID='" + SqlText(FFID) + "'", false)).ToString();
+                    WFINSTANCEID = (objDB.cmdExecuteScalar("SELECT WFINSTANCEID FROM FOLDERSTRUCTURE WHERE FOLDERID='" + SqlText(FFID) + "'", false)).ToString();
                 }
 
                 if (WFINSTANCEID != "-1")
@@ -1066,7 +1066,7 @@ namespace EvlaVia
             try
             {
                 objDB.OpenConnection();
-                if (((object)objDB.cmdExecuteScalar("Select F.FTID FROM FOLDERTEMPLATESTRUCTURE F INNER JOIN FOLDERTEMPLATEASSIGN A On F.FILEFOLDERID=A.FILEFOLDERTEMPLATEID WHERE A.FILEFOLDERID='" + SqlText(SourceID) + "' AND F.FTID IN (SELECT TEMPLATEID FROM CABINETRESTRICTION WHERE FOLDERID ='" + SqlText(DestinationID) + "')", false)).ToString() != "-1")
+                if ((objDB.cmdExecuteScalar("Select F.FTID FROM FOLDERTEMPLATESTRUCTURE F INNER JOIN FOLDERTEMPLATEASSIGN A On F.FILEFOLDERID=A.FILEFOLDERTEMPLATEID WHERE A.FILEFOLDERID='" + SqlText(SourceID) + "' AND F.FTID IN (SELECT TEMPLATEID FROM CABINETRESTRICTION WHERE FOLDERID ='" + SqlText(DestinationID) + "')", false)).ToString() != "-1")
                     return true;
                 else
                     return false;
