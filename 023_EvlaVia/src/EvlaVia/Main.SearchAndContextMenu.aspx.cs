@@ -72,7 +72,7 @@ namespace EvlaVia
                         // Loads the user's last saved search conditions, keyed by SSNO equal to
                         // the user ID. If no row exists, Rows[0] throws and the catch below
                         // reports the error, so no search runs.
-                        DataRow drLastSearchCondition = (DataRow)objDB.cmdDataset("SELECT * FROM SAVESEARCH WHERE SSNO='" + Convert.ToString(clsAppSetting.ApplicationSetting.UserID).Replace("'", "''") + "'").Tables[0].Rows[0];
+                        DataRow drLastSearchCondition = objDB.cmdDataset("SELECT * FROM SAVESEARCH WHERE SSNO='" + Convert.ToString(clsAppSetting.ApplicationSetting.UserID).Replace("'", "''") + "'").Tables[0].Rows[0];
 
                         DataRow drNew = dsSaveSearchTable.Tables["SAVESEARCH"].NewRow();
                         drNew["SSNO"] = DBNull.Value;
