@@ -176,7 +176,7 @@ namespace EvlaVia
 
                     if (clsdt.SendQuickEmail(txtToEmail.Text.ToString(), System.Convert.ToString(clsAppSetting.ApplicationSetting.UserEmail), txtMessage.Text.Trim(), txtSubject.Text.Trim(), ToEmail, txtCC.Text.Trim(), AttachmentIDs))
                     {
-                        System.Web.UI.ScriptManager.RegisterClientScriptBlock(this as System.Web.UI.Page, this.GetType(), "alert", "btnCancel_Click();", true);
+                        System.Web.UI.ScriptManager.RegisterClientScriptBlock(this, this.GetType(), "alert", "btnCancel_Click();", true);
                     }
                     return;
                 }
@@ -189,7 +189,7 @@ namespace EvlaVia
 
             }
             finally{
-                System.Web.UI.ScriptManager.RegisterClientScriptBlock(this as System.Web.UI.Page, this.GetType(), "hideprocess", "HideProcessWindow();", true);
+                System.Web.UI.ScriptManager.RegisterClientScriptBlock(this, this.GetType(), "hideprocess", "HideProcessWindow();", true);
             }
         }
 
