@@ -734,7 +734,7 @@ namespace EvlaVia
                 drss["SPROFILE"] = "1";
                 foreach (Report_Profile item in rep.PROFILEDETAILS)
                 {
-                    Report_Profile item1 = (Report_Profile)item;
+                    Report_Profile item1 = item;
                     DataRow dr1 = dssavesearch.Tables["SSPROFILE"].NewRow();
 
                     dr1["WITHABOVE"] = item1.WITHABOVE;
@@ -850,7 +850,7 @@ namespace EvlaVia
             {
                 foreach (Report_columns item in rep.COLUMNDETAILS)
                 {
-                    Report_columns item1 = (Report_columns)item;
+                    Report_columns item1 = item;
 
                     switch (item1.PROPERTYID)
                     {
@@ -1425,7 +1425,7 @@ namespace EvlaVia
                 {
                     foreach (Report_columns item in rep.COLUMNDETAILS)
                     {
-                        Report_columns item1 = (Report_columns)item;
+                        Report_columns item1 = item;
 
                         if (item1.PROPERTYID == (e.Column as GridViewDataColumn).FieldName)
                         {
