@@ -133,7 +133,7 @@ namespace EvlaVia
                     string STRVAL = strvals[1];
                     
                     DataTable DT_Ext = GetFileProfilePropertiesExternal();
-                    if (Convert.ToBoolean(((DataTable)GetFileProfileProperties()).Rows[0]["ISEXTERNAL"].ToString()))
+                    if (Convert.ToBoolean(GetFileProfileProperties().Rows[0]["ISEXTERNAL"].ToString()))
                     {
                         SetFileProfileProperties(new ClsProfile().GetProfilePropertiesGridValues_External(GrdProfileProps, (DataTable)ViewState["PROFILEPROP"], ref DT_Ext));
                     }
@@ -198,7 +198,7 @@ namespace EvlaVia
                         {
                             string fName = "Document";
 
-                            if (!Convert.ToBoolean(((DataTable)GetFileProfileProperties()).Rows[0]["ISEXTERNAL"].ToString()))
+                            if (!Convert.ToBoolean(GetFileProfileProperties().Rows[0]["ISEXTERNAL"].ToString()))
                             {
                                 DT = objClsProfile.GetProfilePropertiesGridValues(GrdProfileProps, GetFileProfileProperties());
                             }
@@ -212,7 +212,7 @@ namespace EvlaVia
                             txtDescr.Text = objClsProfile.SetMappedFileDescNotes(DTMapping, PROFILEID, DT, true, fName);
                             txtNotes.Text = objClsProfile.SetMappedFileDescNotes(DTMapping, PROFILEID, DT, false, fName);
 
-                            string ProfileID = ((DataTable)GetFileProfileProperties()).Rows[0]["PROFILEID"].ToString();
+                            string ProfileID = GetFileProfileProperties().Rows[0]["PROFILEID"].ToString();
                             CurProfilePropertyValues = GetProfilePropertiesValueList(ProfileID);
                             GrdProfileProps.DataSource = DT;
                             GrdProfileProps.DataBind();
