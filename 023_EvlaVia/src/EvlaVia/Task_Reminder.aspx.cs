@@ -37,7 +37,7 @@ namespace EvlaVia
                     objDB.OpenConnection();
                     if (Request["DUEDATE"] != null)
                     {
-                        DateTime.TryParse((string)(Request["DUEDATE"]), out dt);
+                        DateTime.TryParse(Request["DUEDATE"], out dt);
                         dtDueDate = dt;
                     }
                     lblDueDateVal.Text = string.IsNullOrEmpty(Request["DUEDATE"]) ? string.Empty : dt.ToShortDateString();
@@ -54,7 +54,7 @@ namespace EvlaVia
                 }
                 else
                 {
-                    DateTime.TryParse((string)(Request["DUEDATE"]), out dt);
+                    DateTime.TryParse(Request["DUEDATE"], out dt);
                     dtDueDate = dt;
                     lblDueDateVal.Text = string.IsNullOrEmpty(Request["DUEDATE"]) ? string.Empty : dt.ToShortDateString();
                 }
