@@ -1773,7 +1773,7 @@ namespace EvlaVia
 
                 for (int intCounter = intCurRow; intCounter <= DTProfileProperties.Rows.Count - 1; intCounter++) ///check below for any empty mulitple values
                 {
-                    DataRow drRow = (DataRow)DTProfileProperties.Rows[intCounter];
+                    DataRow drRow = DTProfileProperties.Rows[intCounter];
                     if (drRow["PROPERTYID"].ToString() == strCurPropertyID)
                     {
                         if (drRow["PROPERTYVALUE"].ToString() == "")
@@ -1786,7 +1786,7 @@ namespace EvlaVia
                 int intLastRow = intCurRow;
                 for (int intCounter = intCurRow; intCounter <= DTProfileProperties.Rows.Count - 1; intCounter++) ///check below for any empty mulitple values
                 {
-                    DataRow drRow = (DataRow)DTProfileProperties.Rows[intCounter];
+                    DataRow drRow = DTProfileProperties.Rows[intCounter];
                     if (drRow["PROPERTYID"].ToString() == strCurPropertyID)
                     {
                         if (drRow["PROPERTYVALUE"].ToString() == "")
