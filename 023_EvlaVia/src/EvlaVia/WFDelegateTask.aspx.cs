@@ -94,7 +94,7 @@ namespace EvlaVia
                 {
                     if ((dtUser.Rows[i]["ATTACHMENTID"].ToString() == clsAppSetting.ApplicationSetting.UserID))
                     {
-                        lstIndex.Add((int)i);
+                        lstIndex.Add(i);
                     }
                     else if ((dtUser.Rows[i]["ATTACHMENTID"].ToString()).StartsWith("UR"))
                     {
