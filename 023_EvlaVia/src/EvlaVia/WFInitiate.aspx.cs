@@ -385,7 +385,7 @@ namespace EvlaVia
                         lblDueDt.ClientVisible = true;
                     }
 
-                    ViewState["OBJWF"] = (string)objWF.WFID;
+                    ViewState["OBJWF"] = objWF.WFID;
                     objDB.closeConnection();
                     objDB.Dispose();
                     objDB = null;
@@ -594,7 +594,7 @@ namespace EvlaVia
 
                 HdnFileIDs.Value = HdnFileIDs.Value + ((HdnFileIDs.Value.Trim() != "") ? "#" : "") + FFID;
 
-                ViewState["dtDoc"] = (DataTable)dtDoc;
+                ViewState["dtDoc"] = dtDoc;
                 dtDoc.Dispose();
             }
             catch (Exception ex)
@@ -672,7 +672,7 @@ namespace EvlaVia
                     dtDoc.Rows.Add(drNew);
                 }
 
-                ViewState["dtUser"] = (DataTable)dtDoc;
+                ViewState["dtUser"] = dtDoc;
                 dtDoc.Dispose();
             }
             catch (Exception ex)
@@ -692,7 +692,7 @@ namespace EvlaVia
                         i--;
                     }
                 }
-                ViewState["dtUser"] = (DataTable)dtDoc;
+                ViewState["dtUser"] = dtDoc;
             }
             catch (Exception ex)
             {
@@ -717,7 +717,7 @@ namespace EvlaVia
                 Array.Clear(Included, indexOf, 1);
                 HdnFileIDs.Value = String.Join("#", Included);
 
-                ViewState["dtDoc"] = (DataTable)dtDoc;
+                ViewState["dtDoc"] = dtDoc;
             }
             catch (Exception ex)
             {
