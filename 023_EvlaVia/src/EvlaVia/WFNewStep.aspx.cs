@@ -872,14 +872,14 @@ namespace EvlaVia
                 {
                     int rowPos = GrdTrans.FocusedRowIndex;
                     List<WFStepTransitions> _GT_Data = (List<WFStepTransitions>)Session["GridTransData"];
-                    WFStepTransitions objWFTrans = (WFStepTransitions)_GT_Data.Find(m => m.TRANSID == GrdTrans.GetRowValues(rowPos, "TRANSID").ToString());
+                    WFStepTransitions objWFTrans = _GT_Data.Find(m => m.TRANSID == GrdTrans.GetRowValues(rowPos, "TRANSID").ToString());
                     objWFTrans.TRANSTYPE = "D";
                     ((WFSteps)Session["OBJSTEP"]).DELETEDSTEPTRANSITIONS.Add(objWFTrans);
                     int _count = objWFTrans.ORDERNO;
 
                     for (int i = GrdTrans.FocusedRowIndex + 1; i <= GrdTrans.VisibleRowCount - 1; i++)
                     {
-                        WFStepTransitions objWFTrans_1 = (WFStepTransitions)_GT_Data.Find(m => m.TRANSID == GrdTrans.GetRowValues(i, "TRANSID").ToString());
+                        WFStepTransitions objWFTrans_1 = _GT_Data.Find(m => m.TRANSID == GrdTrans.GetRowValues(i, "TRANSID").ToString());
                         objWFTrans_1.ORDERNO = Convert.ToInt16(_count);
                         // A renumbered transition counts as edited, so "X" becomes "E". Other
                         // types keep their value.
@@ -910,7 +910,7 @@ namespace EvlaVia
                 if (HttpContext.Current.Session["GridTransData"] != null)
                 {
                     List<WFStepTransitions> _GT_Data = (List<WFStepTransitions>)HttpContext.Current.Session["GridTransData"];
-                    WFStepTransitions objWFTrans = (WFStepTransitions)_GT_Data.Find(m => m.TRANSID == transid);
+                    WFStepTransitions objWFTrans = _GT_Data.Find(m => m.TRANSID == transid);
                     foreach (WFSteps step in ((Workflow)HttpContext.Current.Session["OBJWF"]).Steps)
                     {
                         if (step.AUTOTRANSTO == objWFTrans.TRANSID)
@@ -943,8 +943,8 @@ namespace EvlaVia
                     { return; }
 
                     List<WFStepTransitions> _GT_Data = (List<WFStepTransitions>)Session["GridTransData"];
-                    WFStepTransitions objWFTrans = (WFStepTransitions)_GT_Data[rowPos];
-                    WFStepTransitions objWFTrans_1 = (WFStepTransitions)_GT_Data[rowPos - 1];
+                    WFStepTransitions objWFTrans = _GT_Data[rowPos];
+                    WFStepTransitions objWFTrans_1 = _GT_Data[rowPos - 1];
                     short temp = objWFTrans.ORDERNO;
                     short temp1 = objWFTrans_1.ORDERNO;
 
@@ -981,8 +981,8 @@ namespace EvlaVia
                     { return; }
 
                     List<WFStepTransitions> _GT_Data = (List<WFStepTransitions>)Session["GridTransData"];
-                    WFStepTransitions objWFTrans = (WFStepTransitions)_GT_Data[rowPos];
-                    WFStepTransitions objWFTrans_1 = (WFStepTransitions)_GT_Data[rowPos + 1];
+                    WFStepTransitions objWFTrans = _GT_Data[rowPos];
+                    WFStepTransitions objWFTrans_1 = _GT_Data[rowPos + 1];
                     short temp = objWFTrans.ORDERNO;
                     short temp1 = objWFTrans_1.ORDERNO;
 
