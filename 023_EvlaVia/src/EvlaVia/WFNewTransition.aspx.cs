@@ -535,7 +535,7 @@ namespace EvlaVia
                 }
                 else
                 {
-                    ((WFStepTransitions)Session["OBJTRANS"]).TRANSFLAGID = (int)Convert.ToInt16(dvTransAction.GetActionValue(ctlWFActions.ActionType.SetFlag)[0]);
+                    ((WFStepTransitions)Session["OBJTRANS"]).TRANSFLAGID = Convert.ToInt16(dvTransAction.GetActionValue(ctlWFActions.ActionType.SetFlag)[0]);
                 }
 
                 if (dvTransAction.GetActionValue(ctlWFActions.ActionType.SetIndex)[0] == "")
