@@ -23,7 +23,7 @@ namespace EvlaVia
         public override ServiceHostBase CreateServiceHost(string constructorString, Uri[] baseAddresses)
         {
             Type service = Type.GetType(constructorString + ", " + typeof(RESTMelranex.Melranex).Assembly.FullName, true);
-            var host = (ServiceHost)CreateServiceHost(service, baseAddresses);
+            var host = CreateServiceHost(service, baseAddresses);
             var binding = new WebHttpBinding { MaxReceivedMessageSize = 31457280 };
             host.AddServiceEndpoint(typeof(RESTMelranex.IMelranexAPI), binding, "");
             // a sessionless web binding gets one service object per call (Mono's WCF would keep one for the channel,
