@@ -42,7 +42,7 @@ namespace EvlaVia
                     // Reads PROPERTYID from the row just before this one in the same DataView.
                     // Rows of one property must sit next to each other in the view for the repeat
                     // check below to work.
-                    PrevPropID = ((DataView)((DataRowView)GrdRow.DataItem).DataView)[GrdRow.DataItemIndex - 1].Row["PROPERTYID"].ToString();
+                    PrevPropID = ((DataRowView)GrdRow.DataItem).DataView[GrdRow.DataItemIndex - 1].Row["PROPERTYID"].ToString();
                 }
                 // KEY is sent to the client as cp_values on whichever value editor this row uses.
                 keys = ((DataRowView)GrdRow.DataItem)["KEY"].ToString();
