@@ -56,10 +56,10 @@ namespace EvlaVia
             gdEmailList.DataBind();
             gdEmailList.Columns["ID"].Visible = false;
             gdEmailList.Columns["USERID"].Visible = false;
-            gdEmailList.Columns["EMAILID"].Caption = (string)Resources.Resource.col_Email;
-            gdEmailList.Columns["ENAME"].Caption = (string)Resources.Resource.RVname;
-            gdEmailList.Columns["COMPNAME"].Caption = (string)Resources.Resource.col_Company;
-            gdEmailList.Columns["VISIBILITY"].Caption = (string)Resources.Resource.strprivate;
+            gdEmailList.Columns["EMAILID"].Caption = Resources.Resource.col_Email;
+            gdEmailList.Columns["ENAME"].Caption = Resources.Resource.RVname;
+            gdEmailList.Columns["COMPNAME"].Caption = Resources.Resource.col_Company;
+            gdEmailList.Columns["VISIBILITY"].Caption = Resources.Resource.strprivate;
             gdEmailList.Columns["ENAME"].VisibleIndex = 0;
             gdEmailList.Columns["EMAILID"].VisibleIndex = 1;
             gdEmailList.Columns["COMPNAME"].VisibleIndex = 2;
@@ -69,7 +69,7 @@ namespace EvlaVia
             gdEmailList.Columns["COMPNAME"].Width = 40;
             if (clsAppSetting.ApplicationSetting.IsAdmin)
             {
-                gdEmailList.Columns["USERNAME"].Caption = (string)Resources.Resource.col_Created_by;
+                gdEmailList.Columns["USERNAME"].Caption = Resources.Resource.col_Created_by;
                 gdEmailList.Columns["USERNAME"].Width = 30;
                 gdEmailList.Columns["USERNAME"].VisibleIndex = 3;
                 gdEmailList.Columns["VISIBILITY"].VisibleIndex = 4;
