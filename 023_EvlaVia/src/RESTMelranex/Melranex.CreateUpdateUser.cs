@@ -661,7 +661,7 @@ namespace RESTMelranex
                 arrValue = new ArrayList();
                 arrReturn = new ArrayList();
                 arrParam.Add("INTID");
-                arrValue.Add((int)iAction);
+                arrValue.Add(iAction);
                 arrType.Add(Convert.ToInt32(IN_OUT_TYPE.InputType));
                 arrDbType.Add(SqlDbType.Int);
                 arrSize.Add(1);
