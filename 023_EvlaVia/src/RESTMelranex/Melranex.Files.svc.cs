@@ -71,7 +71,7 @@ namespace RESTMelranex
                 arrParam.Add("SUBFOLDER");
                 arrParam.Add("DAYS");
 
-                arrValue.Add((int)16); arrValue.Add(FileID); arrValue.Add(DBNull.Value); arrValue.Add(DBNull.Value);
+                arrValue.Add(16); arrValue.Add(FileID); arrValue.Add(DBNull.Value); arrValue.Add(DBNull.Value);
                 arrValue.Add(DBNull.Value); arrValue.Add(DBNull.Value); arrValue.Add(DBNull.Value);
                 arrValue.Add(DBNull.Value); arrValue.Add(DBNull.Value); arrValue.Add(DBNull.Value);
                 arrValue.Add(DBNull.Value); arrValue.Add(DBNull.Value); arrValue.Add(DBNull.Value);
@@ -157,11 +157,11 @@ namespace RESTMelranex
                 arrParam.Add("FLAG");
                 if (string.IsNullOrEmpty(UserID))
                 {
-                    arrValue.Add((int)7);
+                    arrValue.Add(7);
                 }
                 else
                 {
-                    arrValue.Add((int)8);
+                    arrValue.Add(8);
                     arrParam.Add("USERID");
                     arrValue.Add(UserID);
                 }
@@ -223,7 +223,7 @@ namespace RESTMelranex
                 arrParam = new ArrayList();
                 arrValue = new ArrayList();
                 arrParam.Add("FLAG");
-                arrValue.Add((int)2);
+                arrValue.Add(2);
                 arrParam.Add("FILENAME");
                 arrValue.Add(FileName);
                 dtFiles = ExecuteStoreProcedureFileDetail(arrParam, arrValue);
@@ -284,7 +284,7 @@ namespace RESTMelranex
                 arrParam = new ArrayList();
                 arrValue = new ArrayList();
                 arrParam.Add("FLAG");
-                arrValue.Add((int)17);
+                arrValue.Add(17);
                 arrParam.Add("FILEFLAG");
                 arrValue.Add(FlagName);
                 dtFiles = ExecuteStoreProcedureFileDetail(arrParam, arrValue);
@@ -355,7 +355,7 @@ namespace RESTMelranex
                 arrParam = new ArrayList();
                 arrValue = new ArrayList();
                 arrParam.Add("FLAG");
-                arrValue.Add((int)19);
+                arrValue.Add(19);
                 arrParam.Add("FILEID");
                 arrValue.Add(FileID);
                 dtFileDetail = ExecuteStoreProcedureFileDetail(arrParam, arrValue);
@@ -438,7 +438,7 @@ namespace RESTMelranex
                 arrParam = new ArrayList();
                 arrValue = new ArrayList();
                 arrParam.Add("FLAG");
-                arrValue.Add((int)20);
+                arrValue.Add(20);
                 arrParam.Add("FILEID");
                 arrValue.Add(FileID);
                 dtFileDetail = ExecuteStoreProcedureFileDetail(arrParam, arrValue);
@@ -502,7 +502,7 @@ namespace RESTMelranex
                 arrParam = new ArrayList();
                 arrValue = new ArrayList();
                 arrParam.Add("FLAG");
-                arrValue.Add((int)21);
+                arrValue.Add(21);
                 arrParam.Add("DAYS");
                 arrValue.Add(Convert.ToInt32(Days));
                 arrParam.Add("USERID");
@@ -560,7 +560,7 @@ namespace RESTMelranex
                 arrParam = new ArrayList();
                 arrValue = new ArrayList();
                 arrParam.Add("FLAG");
-                arrValue.Add((int)22);
+                arrValue.Add(22);
                 arrParam.Add("DAYS");
                 arrValue.Add(Convert.ToInt32(Days));
                 arrParam.Add("USERID");
@@ -615,7 +615,7 @@ namespace RESTMelranex
                 arrParam = new ArrayList();
                 arrValue = new ArrayList();
                 arrParam.Add("FLAG");
-                arrValue.Add((int)23);
+                arrValue.Add(23);
                 arrParam.Add("DAYS");
                 arrValue.Add(Convert.ToInt32(Days));
                 arrParam.Add("USERID");
@@ -670,7 +670,7 @@ namespace RESTMelranex
                 arrParam = new ArrayList();
                 arrValue = new ArrayList();
                 arrParam.Add("FLAG");
-                arrValue.Add((int)24);
+                arrValue.Add(24);
                 arrParam.Add("DAYS");
                 arrValue.Add(Convert.ToInt32(Days));
                 arrParam.Add("USERID");
@@ -744,7 +744,7 @@ namespace RESTMelranex
                 arrParam = new ArrayList();
                 arrValue = new ArrayList();
                 arrParam.Add("INTID"); arrParam.Add("FID"); arrParam.Add("UID");
-                arrValue.Add((int)2); arrValue.Add(FileID); arrValue.Add(UserID);
+                arrValue.Add(2); arrValue.Add(FileID); arrValue.Add(UserID);
                 DB = new clsSQLDBOperation(connStr);
                 DB.OpenConnection();
                 try
