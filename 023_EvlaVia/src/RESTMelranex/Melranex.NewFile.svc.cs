@@ -607,7 +607,7 @@ namespace RESTMelranex
                                                         where (string)md["Index"] == dt.Rows[j]["PROPERTYNAME"].ToString()
                                                         select new
                                                         {
-                                                            IndexValue = (string)c["NAME"].ToString()
+                                                            IndexValue = c["NAME"].ToString()
                                                         };
 
                                             foreach (var item in query)
