@@ -194,15 +194,15 @@ namespace RESTMelranex
 
                 //search for profile mappings(property field)
 
-                strPropQ = " (" + ((char)'A').ToString() + "1.PROPERTYVALUE LIKE '%" + strLeftJoin + "%' ESCAPE '\\')";
-                strPropQFF = " (" + ((char)'A').ToString() + "1.PROPERTYVALUE LIKE '%" + strLeftJoin + "%' ESCAPE '\\')";
+                strPropQ = " (" + 'A'.ToString() + "1.PROPERTYVALUE LIKE '%" + strLeftJoin + "%' ESCAPE '\\')";
+                strPropQFF = " (" + 'A'.ToString() + "1.PROPERTYVALUE LIKE '%" + strLeftJoin + "%' ESCAPE '\\')";
                 strPropQ += ")";
                 strPropQFF += ")";
                 cCounter = 'A';
                 strInnerFolderQueryFB = "";
                 strInnerFolderJoin1 = "";
-                strInnerFolderJoin1 = " LEFT OUTER JOIN FILEPROPERTIES " + ((char)cCounter).ToString() + "1 ON F.FILEID=" + ((char)cCounter).ToString() + "1.FILEID";
-                strInnerFolderQueryFB = " LEFT OUTER JOIN FOLDERPROPERTIES " + ((char)cCounter).ToString() + "1 ON F.FOLDERID=" + ((char)cCounter).ToString() + "1.FOLDERID";
+                strInnerFolderJoin1 = " LEFT OUTER JOIN FILEPROPERTIES " + cCounter.ToString() + "1 ON F.FILEID=" + cCounter.ToString() + "1.FILEID";
+                strInnerFolderQueryFB = " LEFT OUTER JOIN FOLDERPROPERTIES " + cCounter.ToString() + "1 ON F.FOLDERID=" + cCounter.ToString() + "1.FOLDERID";
 
                 DB = new DBOperation.clsSQLDBOperation(connStr);
                 DB.OpenConnection();
