@@ -451,7 +451,7 @@ namespace RESTMelranex
                         }
 
 
-                        if (((object)DB.cmdExecuteScalar("SELECT SECURITYID FROM SECURITYTEMPLATE WHERE UPPER(SECURITYID) ='" + obj.SEID.ToUpper().Trim().Replace("'", "''") + "'", false)).ToString() == "-1")
+                        if ((DB.cmdExecuteScalar("SELECT SECURITYID FROM SECURITYTEMPLATE WHERE UPPER(SECURITYID) ='" + obj.SEID.ToUpper().Trim().Replace("'", "''") + "'", false)).ToString() == "-1")
                         {
                             
                             UserReturn = new CreateUserReturn();
