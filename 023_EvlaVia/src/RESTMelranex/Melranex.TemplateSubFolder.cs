@@ -101,7 +101,7 @@ namespace RESTMelranex
                             // takes the array length.
                             if ((object)bytThumb != System.DBNull.Value)
                             {
-                                ThumbnailLength = ((System.Array)((System.Byte[])bytThumb)).Length;
+                                ThumbnailLength = bytThumb.Length;
                             }
                             else
                             {
