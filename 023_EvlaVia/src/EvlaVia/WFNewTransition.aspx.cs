@@ -243,10 +243,10 @@ namespace EvlaVia
                             }
 
                             AttachTo.AssignDatasource = (DataTable)ViewState["dtUser"];
-                            string abc = AttachTo.GetItemList;
-                            bool s = AttachTo.ShowWorkflowUser;
-                            bool bs = AttachTo.IsTriggeredByUser;
-                            bool sdd = AttachTo.ShowOnlyInitiator;
+                            string itemList = AttachTo.GetItemList;
+                            bool showWorkflowUser = AttachTo.ShowWorkflowUser;
+                            bool isTriggeredByUser = AttachTo.IsTriggeredByUser;
+                            bool showOnlyInitiator = AttachTo.ShowOnlyInitiator;
                             upTo.Update();
                         }
                         txtSubject.Text = objWFStepTrans.SUBJECT;
@@ -327,10 +327,10 @@ namespace EvlaVia
                         if (strBeginype == "TO")
                         {
                             AttachTo.AssignDatasource = (DataTable)ViewState["dtUser"];
-                            string abc = AttachTo.GetItemList;
-                            bool s = AttachTo.ShowWorkflowUser;
-                            bool bs = AttachTo.IsTriggeredByUser;
-                            bool sdd = AttachTo.ShowOnlyInitiator;
+                            string itemList = AttachTo.GetItemList;
+                            bool showWorkflowUser = AttachTo.ShowWorkflowUser;
+                            bool isTriggeredByUser = AttachTo.IsTriggeredByUser;
+                            bool showOnlyInitiator = AttachTo.ShowOnlyInitiator;
                             upTo.Update();
                         }
                     }
@@ -349,10 +349,10 @@ namespace EvlaVia
                             DataTable dtData = AttachTo.getItemSource;
                             RemoveUser(strFileID, dtData);
                             AttachTo.AssignDatasource = (DataTable)ViewState["dtUser"];
-                            string abc = AttachTo.GetItemList;
-                            bool s = AttachTo.ShowWorkflowUser;
-                            bool bs = AttachTo.IsTriggeredByUser;
-                            bool sdd = AttachTo.ShowOnlyInitiator;
+                            string itemList = AttachTo.GetItemList;
+                            bool showWorkflowUser = AttachTo.ShowWorkflowUser;
+                            bool isTriggeredByUser = AttachTo.IsTriggeredByUser;
+                            bool showOnlyInitiator = AttachTo.ShowOnlyInitiator;
                             upTo.Update();
                         }
                     }
