@@ -84,7 +84,7 @@ namespace RESTMelranex
             int cnt = 0;
             string secid = "";
             string duptype = "NEWFILE";
-            string f = "";
+            string duplicateId = "";
             string notes = "";
             LoginDetails obj = new LoginDetails();
             DBOperation.clsSQLDBOperation firstDB = null, storeDB = null;
@@ -186,11 +186,11 @@ namespace RESTMelranex
                 // that name is in the folder; otherwise the result is used later as the existing
                 // file id. Quotes are doubled because the values are concatenated into the SQL
                 // text.
-                f = DB.cmdExecuteScalar("SELECT DBO.ISDUPLICATEBYNAME('" + Name.Replace("'", "''").ToUpper() + "','" + (ParentID ?? "").Replace("'", "''") + "',0)", false).ToString();
+                duplicateId = DB.cmdExecuteScalar("SELECT DBO.ISDUPLICATEBYNAME('" + Name.Replace("'", "''").ToUpper() + "','" + (ParentID ?? "").Replace("'", "''") + "',0)", false).ToString();
                 // When no duplicate exists, or no Duplicate code is passed, duptype stays NEWFILE.
                 // Overwrite ("2") and new version ("3") each need an extra right on the parent
                 // folder. Any unknown code falls back to NEWFILE.
-                if (f != "-1" && !string.IsNullOrEmpty(Duplicate))
+                if (duplicateId != "-1" && !string.IsNullOrEmpty(Duplicate))
                 {
                     switch (Duplicate)
                     {
@@ -339,7 +339,7 @@ namespace RESTMelranex
                 arrParam.Add("SRCFLID");
                 // The same duplicate id goes into SRCFLID and FILEID (line 697). An empty result
                 // or "-1" becomes DBNull.
-                arrValue.Add((!(f == "-1") && !(f == "")) ? f : (object)DBNull.Value);
+                arrValue.Add((!(duplicateId == "-1") && !(duplicateId == "")) ? duplicateId : (object)DBNull.Value);
                 arrType.Add(ParameterDirection.Input);
                 arrDbType.Add(SqlDbType.Char);
                 arrSize.Add(15);
@@ -697,7 +697,7 @@ namespace RESTMelranex
                 arrSize.Add(8);
 
                 arrParam.Add("FILEID");
-                arrValue.Add((!(f == "-1") && !(f == "")) ? f : (object)DBNull.Value);
+                arrValue.Add((!(duplicateId == "-1") && !(duplicateId == "")) ? duplicateId : (object)DBNull.Value);
                 arrType.Add(ParameterDirection.InputOutput);
                 arrDbType.Add(SqlDbType.Char);
                 arrSize.Add(10);
