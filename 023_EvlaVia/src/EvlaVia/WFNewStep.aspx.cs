@@ -583,12 +583,12 @@ namespace EvlaVia
                     ViewState["dtUser"] = null;
                     // The argument format is "RemoveItem##target##id". Only the id is matched
                     // against ATTACHMENTID.
-                    string p = Request[postEventArgumentID].Split(new[] { "##" }, StringSplitOptions.None)[1];
-                    string f = Request[postEventArgumentID].Split(new[] { "##" }, StringSplitOptions.None)[2];
-                    if (p.ToString() == "STEPPARTICIPANTS")
+                    string target = Request[postEventArgumentID].Split(new[] { "##" }, StringSplitOptions.None)[1];
+                    string itemId = Request[postEventArgumentID].Split(new[] { "##" }, StringSplitOptions.None)[2];
+                    if (target.ToString() == "STEPPARTICIPANTS")
                     {
                         DataTable dtDoc = AttachParticipants.getItemSource;
-                        RemoveUser(f, dtDoc);
+                        RemoveUser(itemId, dtDoc);
                         AttachParticipants.AssignDatasource = (DataTable)ViewState["dtUser"];
                         _ = AttachParticipants.GetItemList;
                         _ = AttachParticipants.ShowWorkflowUser;
@@ -596,10 +596,10 @@ namespace EvlaVia
                         _ = AttachParticipants.ShowOnlyInitiator;
                         upParticipants.Update();
                     }
-                    else if (p.ToString() == "BEFORE")
+                    else if (target.ToString() == "BEFORE")
                     {
                         DataTable dtDoc = AttachToBefore.getItemSource;
-                        RemoveUser(f, dtDoc);
+                        RemoveUser(itemId, dtDoc);
                         AttachToBefore.AssignDatasource = (DataTable)ViewState["dtUser"];
                         _ = AttachToBefore.GetItemList;
                         _ = AttachToBefore.ShowWorkflowUser;
@@ -607,10 +607,10 @@ namespace EvlaVia
                         _ = AttachToBefore.ShowOnlyInitiator;
                         upBefore.Update();
                     }
-                    else if (p.ToString() == "AFTER")
+                    else if (target.ToString() == "AFTER")
                     {
                         DataTable dtDoc = AttachToAfter.getItemSource;
-                        RemoveUser(f, dtDoc);
+                        RemoveUser(itemId, dtDoc);
                         AttachToAfter.AssignDatasource = (DataTable)ViewState["dtUser"];
                         _ = AttachToAfter.GetItemList;
                         _ = AttachToAfter.ShowWorkflowUser;
@@ -618,10 +618,10 @@ namespace EvlaVia
                         _ = AttachToAfter.ShowOnlyInitiator;
                         upAfter.Update();
                     }
-                    else if (p.ToString() == "REFDOCS")
+                    else if (target.ToString() == "REFDOCS")
                     {
                         DataTable dtDoc = AttachRefDocs.getItemSource;
-                        RemoveDoc(f, dtDoc);
+                        RemoveDoc(itemId, dtDoc);
                         AttachRefDocs.AssignDatasource = (DataTable)ViewState["dtDoc"];
                         upRefDocs.Update();
                     }
