@@ -372,9 +372,9 @@ namespace EvlaVia
                         }
                         else
                         {
-                            string dd = GetAvailableProfiles();
-                            dvTransInitialAction.PropertyList = dd;
-                            dvTransCancelAction.PropertyList = dd;
+                            string availableProfiles = GetAvailableProfiles();
+                            dvTransInitialAction.PropertyList = availableProfiles;
+                            dvTransCancelAction.PropertyList = availableProfiles;
                         }
                     }
                     else if (Request[postEventArgumentID].ToString().StartsWith("CREATESTEPS##"))
