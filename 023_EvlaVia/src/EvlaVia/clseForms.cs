@@ -1131,9 +1131,9 @@ namespace EvlaVia
                                 byte[] imageData = Convert.FromBase64String(p);
                                 MemoryStream ms = new MemoryStream(imageData, 0, imageData.Length);
                                 ms.Write(imageData, 0, imageData.Length);
-                                var test = System.Drawing.Image.FromStream(ms, true);
-                                test = ScaleImage(test, 200, 50);
-                                server.Document.Images.Insert(range.Start, test);
+                                var image = System.Drawing.Image.FromStream(ms, true);
+                                image = ScaleImage(image, 200, 50);
+                                server.Document.Images.Insert(range.Start, image);
                                 //Delete Tag
                                 server.Document.Delete(range);
 
@@ -1145,9 +1145,9 @@ namespace EvlaVia
                                 byte[] imageData = Convert.FromBase64String(p);
                                 MemoryStream ms = new MemoryStream(imageData, 0, imageData.Length);
                                 ms.Write(imageData, 0, imageData.Length);
-                                var test = System.Drawing.Image.FromStream(ms, true);
-                                test = ScaleImage(test, 200, 50);
-                                subDoc.Images.Insert(range.Start, test);
+                                var image = System.Drawing.Image.FromStream(ms, true);
+                                image = ScaleImage(image, 200, 50);
+                                subDoc.Images.Insert(range.Start, image);
                                 subDoc.Delete(range);
                                 ms.Close();
                                 ms.Dispose();
@@ -1159,9 +1159,9 @@ namespace EvlaVia
                                 byte[] imageData = Convert.FromBase64String(p);
                                 MemoryStream ms = new MemoryStream(imageData, 0, imageData.Length);
                                 ms.Write(imageData, 0, imageData.Length);
-                                var test = System.Drawing.Image.FromStream(ms, true);
-                                test = ScaleImage(test, 200, 50);
-                                subDocFooter.Images.Insert(range.Start, test);
+                                var image = System.Drawing.Image.FromStream(ms, true);
+                                image = ScaleImage(image, 200, 50);
+                                subDocFooter.Images.Insert(range.Start, image);
                                 subDocFooter.Delete(range);
                                 ms.Close();
                                 ms.Dispose();
