@@ -2812,22 +2812,22 @@ namespace EvlaVia
                         string[] word = strVal.Split(Delimeters, StringSplitOptions.None);
                         for (int i = 0; i < word.Count(); i++)
                         {
-                            string test1 = "";
-                            test1 = word[i];
-                            if (test1 != "")
+                            string strWord = "";
+                            strWord = word[i];
+                            if (strWord != "")
                             {
 
                                 if (i == 1)
                                 {
-                                    strProperty = test1.Substring(0, 6);
+                                    strProperty = strWord.Substring(0, 6);
                                 }
                                 else if (i == 2)
                                 {
-                                    Formatype = test1;
+                                    Formatype = strWord;
                                 }
                                 else if (i == 3)
                                 {
-                                    if (test1.ToUpper().Contains("true".ToUpper()))
+                                    if (strWord.ToUpper().Contains("true".ToUpper()))
                                     {
                                         Strtype = true;
                                     }
