@@ -269,8 +269,7 @@ namespace EvlaVia
             {
                 DB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                 DB.OpenConnection();
-                string grpright = DB.cmdExecuteScalar("SELECT GROUPRIGHT FROM GROUPMASTER WHERE GROUPID='" + SqlText(GroupId.ToString()) + "'", false).ToString();
-                return grpright;
+                return DB.cmdExecuteScalar("SELECT GROUPRIGHT FROM GROUPMASTER WHERE GROUPID='" + SqlText(GroupId.ToString()) + "'", false).ToString();
             }
             catch (Exception ex)
             {
