@@ -209,13 +209,11 @@ namespace EvlaVia
                 }
                 else if (val == "EMAILID")
                 {
-                    string strEmail = objDB.cmdExecuteScalar("SELECT EMAIL FROM USERMASTER WHERE USERID='" + SqlUserId() + "'",false).ToString();
-                    return strEmail;
+                    return objDB.cmdExecuteScalar("SELECT EMAIL FROM USERMASTER WHERE USERID='" + SqlUserId() + "'",false).ToString();
                 }
                 else if (val == "COMPANY")
                 {
-                    string strCompany = objDB.cmdExecuteScalar("SELECT COMPANYNAME FROM SETTING", false).ToString();
-                    return strCompany;
+                    return objDB.cmdExecuteScalar("SELECT COMPANYNAME FROM SETTING", false).ToString();
                 }
                 else if (val == "TITLE")
                 {
