@@ -1017,13 +1017,11 @@ namespace EvlaVia.SignRequest
                 }
                 else if (isDeleteFile)
                 {
-                    string retval = Resources.messages.SS_5;
-                    return retval;
+                    return Resources.messages.SS_5;
                 }
                 else if (file_format)
                 {
-                    string retval = "One or more selected files were not PDF and hence were removed. Select only PDF files for Signature Request.";
-                    return retval;
+                    return "One or more selected files were not PDF and hence were removed. Select only PDF files for Signature Request.";
                 }
                 return "SUCCESS";
             }
