@@ -142,8 +142,7 @@ namespace EvlaVia
                 // once per added document.
                 objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
-                string strTagvalue = (string)objDB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='ROOTNODE'", false);
-                return strTagvalue;
+                return (string)objDB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='ROOTNODE'", false);
             }
         }
         public DataTable AssignDatasource
