@@ -65,8 +65,7 @@ namespace EvlaVia.web_Digi_Sign
             {
                 EvlaVia.Classes.clsSignRequest.ClearSignReqTempTable(tknid);
             }
-            string success = result;
-            return success;
+            return result;
         }
 
     }
