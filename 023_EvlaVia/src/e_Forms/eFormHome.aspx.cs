@@ -400,8 +400,7 @@ namespace e_Forms
             valList.Add(parName);
             parList.Add("VALUE");
             valList.Add(parValue);
-            int _result = Convert.ToInt16(objSQLDB.storeProcedureNonQuery("WEBEFORM_CHECKNAMES", parList, valList));
-            return _result;
+            return Convert.ToInt16(objSQLDB.storeProcedureNonQuery("WEBEFORM_CHECKNAMES", parList, valList));
         }
 
         private void SaveNameandData(int mode)
