@@ -658,7 +658,7 @@ namespace EvlaVia
                 using (ManagementObjectCollection results = searcher.Get())
                 {
                     foreach (ManagementObject service in results)
-                        return Convert.ToString(service["startname"].ToString());
+                        return service["startname"].ToString();
                 }
             }
             catch (Exception err)
