@@ -663,10 +663,10 @@ Public Class frmWFAuditLog
             report.XrLabel5.DataBindings.Add("Text", dtHistory, "ACTIONDATE")
             report.XrLabel6.DataBindings.Add("Text", dtHistory, "TRANSITIONNAME")
 
-            report.GroupHeader4.GroupFields.AddRange(New DevExpress.XtraReports.UI.GroupField() {New DevExpress.XtraReports.UI.GroupField(CStr("WFNAME"), DevExpress.XtraReports.UI.XRColumnSortOrder.Ascending)})
-            report.GroupHeader3.GroupFields.AddRange(New DevExpress.XtraReports.UI.GroupField() {New DevExpress.XtraReports.UI.GroupField(CStr("INSTANCEID"), DevExpress.XtraReports.UI.XRColumnSortOrder.Ascending)})
-            report.GroupHeader2.GroupFields.AddRange(New DevExpress.XtraReports.UI.GroupField() {New DevExpress.XtraReports.UI.GroupField(CStr("PROCESSID"), DevExpress.XtraReports.UI.XRColumnSortOrder.Ascending)})
-            report.GroupHeader1.GroupFields.AddRange(New DevExpress.XtraReports.UI.GroupField() {New DevExpress.XtraReports.UI.GroupField(CStr("uPROCESSID"), DevExpress.XtraReports.UI.XRColumnSortOrder.Ascending)})
+            report.GroupHeader4.GroupFields.AddRange(New DevExpress.XtraReports.UI.GroupField() {New DevExpress.XtraReports.UI.GroupField("WFNAME", DevExpress.XtraReports.UI.XRColumnSortOrder.Ascending)})
+            report.GroupHeader3.GroupFields.AddRange(New DevExpress.XtraReports.UI.GroupField() {New DevExpress.XtraReports.UI.GroupField("INSTANCEID", DevExpress.XtraReports.UI.XRColumnSortOrder.Ascending)})
+            report.GroupHeader2.GroupFields.AddRange(New DevExpress.XtraReports.UI.GroupField() {New DevExpress.XtraReports.UI.GroupField("PROCESSID", DevExpress.XtraReports.UI.XRColumnSortOrder.Ascending)})
+            report.GroupHeader1.GroupFields.AddRange(New DevExpress.XtraReports.UI.GroupField() {New DevExpress.XtraReports.UI.GroupField("uPROCESSID", DevExpress.XtraReports.UI.XRColumnSortOrder.Ascending)})
 
         Catch ex As Exception
 
