@@ -37,7 +37,7 @@ Public Class frmMoreAuditLogDetails
         gdEvents.RepositoryItems.Add(btndocsAttached)
         btndocsAttached.NullText = " "
         ' The popup's width of 120 is the reason for the 122 offset in the click handlers.
-        lstbox.Size = New System.Drawing.Size(CInt(120), CInt(95))
+        lstbox.Size = New System.Drawing.Size(120, 95)
         lstbox.ImageList = imglstMain
         ' The popup list is created once and reused for attached and referenced documents alike,
         ' showing one list at a time.
