@@ -904,8 +904,7 @@ Public Module ModMain
                 extn = CreateZeroKBFile([extension])
             End If
 
-            Dim imgd = DevExpress.Utils.Helpers.FileSystemHelper.GetImage(extn, 1, New Size(16, 16))
-            Return imgd
+            Return DevExpress.Utils.Helpers.FileSystemHelper.GetImage(extn, 1, New Size(16, 16))
         Catch ex As Exception
             WriteLogError(LogLocation.Client, ex)
         End Try
