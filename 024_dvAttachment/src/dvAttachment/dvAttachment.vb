@@ -350,8 +350,7 @@ Public Class dvAttachment
         Get
             Dim strItemList As String = GetItemList
             ' Quotes are doubled so the list can sit inside a SQL string literal.
-            Dim strIds As String = objDB.cmdExecuteScalar("SELECT DBO.WF_GETUSERIDS('" & strItemList.Replace("'", "''") & "',NULL,NULL)", False)
-            Return strIds
+            Return objDB.cmdExecuteScalar("SELECT DBO.WF_GETUSERIDS('" & strItemList.Replace("'", "''") & "',NULL,NULL)", False)
         End Get
     End Property
 
