@@ -113,8 +113,8 @@ Public Class frmEntry
                         ' recycle bin option is chosen.
                         txtDocsLocation.Text = GetNamePath(objArc.LOCATION, "N")
                         If txtDocsLocation.Text = "FALSE" Then
-                            txtDocsLocation.Text = CStr("Location Deleted")
-                            txtDocsLocation.Tag = CStr("FALSE")
+                            txtDocsLocation.Text = "Location Deleted"
+                            txtDocsLocation.Tag = "FALSE"
                         Else
                             txtDocsLocation.Text = txtDocsLocation.Text
                         End If
