@@ -1070,7 +1070,7 @@ Public Class dvAttachment
             ' M3.
             Dim blnfound As Boolean = True
             ' True when some item failed the profile check, which shows M9.
-            Dim intFoundCount As Boolean
+            Dim blnNotInProfile As Boolean
             Dim strFileID As String
             Dim blnWFapply As Boolean
             Dim blnweak As Boolean
@@ -1117,11 +1117,11 @@ Public Class dvAttachment
                                 blnWFapply = True
                             End If
                         Else
-                            intFoundCount = True
+                            blnNotInProfile = True
                         End If
                     End If
                 Next
-                If intFoundCount Then
+                If blnNotInProfile Then
                     DevExpress.XtraEditors.XtraMessageBox.Show(Me, My.Resources.M9, strGalbeRioTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
                 If blnWFapply Then
