@@ -340,7 +340,7 @@ Public Class EmailAlert
         Try
             Dim MailTo() As String
             Dim ctr As Int16
-            Dim tog As Boolean
+            Dim blnSaveFailed As Boolean
 
             If Me.txtTO.Text.Trim = "" Or Me.txtTO.Text = My.Resources.frmServer_txtTO_Text Then
                 MsgBoxAlias.Show(Message("EA6"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -378,19 +378,19 @@ Public Class EmailAlert
             End If
             If UpdateAlertFlag("EMAILTO", Me.txtTO.Text, DBNull.Value) = False Then
                 Me.txtTO.Focus()
-                tog = True
+                blnSaveFailed = True
             ElseIf UpdateAlertFlag("DOCEXPORT", CStr(Me.chkAlertExport.Checked), Val(Me.txtExpDocCount.Text)) = False Then
                 Me.chkAlertExport.Focus()
-                tog = True
+                blnSaveFailed = True
             ElseIf UpdateAlertFlag("SCHDBKP", CStr(Me.chkAlertSchdBkp.Checked), Me.chkAlertSchdBkpFailure.Checked.ToString) = False Then
                 Me.chkAlertSchdBkp.Focus()
-                tog = True
+                blnSaveFailed = True
             ElseIf UpdateAlertFlag("SERVICEDOWN", CStr(Me.chkAlertServiceDown.Checked), DBNull.Value) = False Then
                 Me.chkAlertServiceDown.Focus()
-                tog = True
+                blnSaveFailed = True
             End If
 
-            If tog = True Then
+            If blnSaveFailed = True Then
                 MsgBoxAlias.Show(Message("EA8"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
                 MsgBoxAlias.Show(Message("EA9"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
