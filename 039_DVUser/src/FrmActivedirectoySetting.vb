@@ -119,9 +119,9 @@ Partial Public Class FrmActivedirectoySetting
                 Else
                     strpassword = dr("ADPASSWORD").ToString
                     strdecrypt = ""
-                    Dim readonly_ As Boolean
-                    readonly_ = False
-                    strdecrypt = DecryptString(strpassword, strdecrypt, readonly_)
+                    Dim blnDecryptFailed As Boolean
+                    blnDecryptFailed = False
+                    strdecrypt = DecryptString(strpassword, strdecrypt, blnDecryptFailed)
                 End If
 
             Next
