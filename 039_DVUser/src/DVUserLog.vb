@@ -40,9 +40,9 @@ Public Class DVUserLog
         End Get
         Set(Value As DVUserModule.UseAt)
             ' This writes the module-level value, so every instance of the control shares it.
-            ' Values other than 0 and Server leave the icon unchanged.
+            ' Values other than Client and Server leave the icon unchanged.
             _controlUseAt = Value
-            If _controlUseAt = 0 Then
+            If _controlUseAt = UseAt.Client Then
                 newImage = New Icon(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(GetType(DVUserModule), "AppIconClient.ico"))
             ElseIf _controlUseAt = UseAt.Server Then
                 newImage = New Icon(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(GetType(DVUserModule), "AppIcon.ico"))
@@ -72,8 +72,8 @@ Public Class DVUserLog
                 objDB = New DBOperation.clsSQLDBOperation(ConnectionString)
             End If
         Catch ex As Exception
-            ' The log location follows ControlUseAt. Values other than 0 and Server write nothing.
-            If _controlUseAt = 0 Then
+            ' The log location follows ControlUseAt. Values other than Client and Server write nothing.
+            If _controlUseAt = UseAt.Client Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
@@ -89,7 +89,7 @@ Public Class DVUserLog
                 objDB = Nothing
             End If
         Catch ex As Exception
-            If _controlUseAt = 0 Then
+            If _controlUseAt = UseAt.Client Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Client, ex)
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(GalbeRio.ModMain.LogLocation.Server, ex)
