@@ -36,7 +36,7 @@ Partial Public Class frmSingatureLog
     Private Sub frmSingatureLog_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         Try
 
-            If ControlUseAtMain = 0 Then
+            If ControlUseAtMain = UseAt.Client Then
                 newImage = New System.Drawing.Icon(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(GetType(mainModule), "AppIconClient.ico"))
                 Me.Text = GalbeRio.ModMain.strDVTitleClient & " - " & Me.Text
                 msgTitle = GalbeRio.ModMain.strDVTitleClient
