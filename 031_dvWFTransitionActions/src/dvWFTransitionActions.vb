@@ -552,10 +552,10 @@ Public Class dvWFTransitionActions
             Select Case action
                 Case ActionType.SetFlag
 
-                    gvAction.SetRowCellValue(Convert.ToInt32(4), gvAction.Columns("TOVALUE"), value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(4), gvAction.Columns("TOVALUE1"), DBNull.Value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(4), gvAction.Columns("TOVALUE2"), DBNull.Value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(4), gvAction.Columns("TOVALUE3"), DBNull.Value)
+                    gvAction.SetRowCellValue(4, gvAction.Columns("TOVALUE"), value)
+                    gvAction.SetRowCellValue(4, gvAction.Columns("TOVALUE1"), DBNull.Value)
+                    gvAction.SetRowCellValue(4, gvAction.Columns("TOVALUE2"), DBNull.Value)
+                    gvAction.SetRowCellValue(4, gvAction.Columns("TOVALUE3"), DBNull.Value)
                 Case ActionType.CopyFile
                     If value = "" Then
                         value = ""
@@ -578,10 +578,10 @@ Public Class dvWFTransitionActions
                             value = GetPath(value, "N").Split(">")(1)
                         End If
                     End If
-                    gvAction.SetRowCellValue(Convert.ToInt32(7), gvAction.Columns("TOVALUE"), value.ToString)
-                    gvAction.SetRowCellValue(Convert.ToInt32(7), gvAction.Columns("TOVALUE1"), value1)
-                    gvAction.SetRowCellValue(Convert.ToInt32(7), gvAction.Columns("TOVALUE2"), DBNull.Value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(7), gvAction.Columns("TOVALUE3"), DBNull.Value)
+                    gvAction.SetRowCellValue(7, gvAction.Columns("TOVALUE"), value.ToString)
+                    gvAction.SetRowCellValue(7, gvAction.Columns("TOVALUE1"), value1)
+                    gvAction.SetRowCellValue(7, gvAction.Columns("TOVALUE2"), DBNull.Value)
+                    gvAction.SetRowCellValue(7, gvAction.Columns("TOVALUE3"), DBNull.Value)
                 Case ActionType.MoveFile
                     If value = "" Then
                         value = ""
@@ -598,10 +598,10 @@ Public Class dvWFTransitionActions
                             value = GetPath(value, "N").Split(">")(1)
                         End If
                     End If
-                    gvAction.SetRowCellValue(Convert.ToInt32(0), gvAction.Columns("TOVALUE"), value.ToString)
-                    gvAction.SetRowCellValue(Convert.ToInt32(0), gvAction.Columns("TOVALUE1"), value1)
-                    gvAction.SetRowCellValue(Convert.ToInt32(0), gvAction.Columns("TOVALUE2"), DBNull.Value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(0), gvAction.Columns("TOVALUE3"), DBNull.Value)
+                    gvAction.SetRowCellValue(0, gvAction.Columns("TOVALUE"), value.ToString)
+                    gvAction.SetRowCellValue(0, gvAction.Columns("TOVALUE1"), value1)
+                    gvAction.SetRowCellValue(0, gvAction.Columns("TOVALUE2"), DBNull.Value)
+                    gvAction.SetRowCellValue(0, gvAction.Columns("TOVALUE3"), DBNull.Value)
 
                 Case ActionType.SetExportTo
                     If value = "" Then
@@ -620,20 +620,20 @@ Public Class dvWFTransitionActions
                             End If
                         End If
                     End If
-                    gvAction.SetRowCellValue(Convert.ToInt32(2), gvAction.Columns("TOVALUE"), value.ToString)
-                    gvAction.SetRowCellValue(Convert.ToInt32(2), gvAction.Columns("TOVALUE1"), value1)
-                    gvAction.SetRowCellValue(Convert.ToInt32(2), gvAction.Columns("TOVALUE2"), DBNull.Value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(2), gvAction.Columns("TOVALUE3"), DBNull.Value)
+                    gvAction.SetRowCellValue(2, gvAction.Columns("TOVALUE"), value.ToString)
+                    gvAction.SetRowCellValue(2, gvAction.Columns("TOVALUE1"), value1)
+                    gvAction.SetRowCellValue(2, gvAction.Columns("TOVALUE2"), DBNull.Value)
+                    gvAction.SetRowCellValue(2, gvAction.Columns("TOVALUE3"), DBNull.Value)
                 Case ActionType.ConvertToPdf
-                    gvAction.SetRowCellValue(Convert.ToInt32(3), gvAction.Columns("TOVALUE"), value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(3), gvAction.Columns("TOVALUE1"), DBNull.Value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(3), gvAction.Columns("TOVALUE2"), DBNull.Value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(3), gvAction.Columns("TOVALUE3"), DBNull.Value)
+                    gvAction.SetRowCellValue(3, gvAction.Columns("TOVALUE"), value)
+                    gvAction.SetRowCellValue(3, gvAction.Columns("TOVALUE1"), DBNull.Value)
+                    gvAction.SetRowCellValue(3, gvAction.Columns("TOVALUE2"), DBNull.Value)
+                    gvAction.SetRowCellValue(3, gvAction.Columns("TOVALUE3"), DBNull.Value)
                 Case ActionType.SetDocNotes
-                    gvAction.SetRowCellValue(Convert.ToInt32(10), gvAction.Columns("TOVALUE"), value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(10), gvAction.Columns("TOVALUE1"), DBNull.Value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(10), gvAction.Columns("TOVALUE2"), DBNull.Value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(10), gvAction.Columns("TOVALUE3"), DBNull.Value)
+                    gvAction.SetRowCellValue(10, gvAction.Columns("TOVALUE"), value)
+                    gvAction.SetRowCellValue(10, gvAction.Columns("TOVALUE1"), DBNull.Value)
+                    gvAction.SetRowCellValue(10, gvAction.Columns("TOVALUE2"), DBNull.Value)
+                    gvAction.SetRowCellValue(10, gvAction.Columns("TOVALUE3"), DBNull.Value)
                 Case ActionType.SetIndex
                     Dim StrDiplayIndexName As String = ""
                     ' value is the comma-separated property id list. On "-1" or "" the display
@@ -675,21 +675,21 @@ Public Class dvWFTransitionActions
                     End If
 
 
-                    gvAction.SetRowCellValue(Convert.ToInt32(1), gvAction.Columns("TOVALUE"), StrDiplayIndexName)
-                    gvAction.SetRowCellValue(Convert.ToInt32(1), gvAction.Columns("TOVALUE1"), value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(1), gvAction.Columns("TOVALUE2"), value1)
+                    gvAction.SetRowCellValue(1, gvAction.Columns("TOVALUE"), StrDiplayIndexName)
+                    gvAction.SetRowCellValue(1, gvAction.Columns("TOVALUE1"), value)
+                    gvAction.SetRowCellValue(1, gvAction.Columns("TOVALUE2"), value1)
                     ' Here TOVALUE3 gets the raw values, the same as TOVALUE2.
-                    gvAction.SetRowCellValue(Convert.ToInt32(1), gvAction.Columns("TOVALUE3"), value1)
+                    gvAction.SetRowCellValue(1, gvAction.Columns("TOVALUE3"), value1)
                 Case ActionType.SetSection
-                    gvAction.SetRowCellValue(Convert.ToInt32(11), gvAction.Columns("TOVALUE"), value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(11), gvAction.Columns("TOVALUE1"), DBNull.Value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(11), gvAction.Columns("TOVALUE2"), DBNull.Value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(11), gvAction.Columns("TOVALUE3"), DBNull.Value)
+                    gvAction.SetRowCellValue(11, gvAction.Columns("TOVALUE"), value)
+                    gvAction.SetRowCellValue(11, gvAction.Columns("TOVALUE1"), DBNull.Value)
+                    gvAction.SetRowCellValue(11, gvAction.Columns("TOVALUE2"), DBNull.Value)
+                    gvAction.SetRowCellValue(11, gvAction.Columns("TOVALUE3"), DBNull.Value)
                 Case ActionType.SetSecurity
-                    gvAction.SetRowCellValue(Convert.ToInt32(5), gvAction.Columns("TOVALUE"), value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(5), gvAction.Columns("TOVALUE1"), DBNull.Value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(5), gvAction.Columns("TOVALUE2"), DBNull.Value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(5), gvAction.Columns("TOVALUE3"), DBNull.Value)
+                    gvAction.SetRowCellValue(5, gvAction.Columns("TOVALUE"), value)
+                    gvAction.SetRowCellValue(5, gvAction.Columns("TOVALUE1"), DBNull.Value)
+                    gvAction.SetRowCellValue(5, gvAction.Columns("TOVALUE2"), DBNull.Value)
+                    gvAction.SetRowCellValue(5, gvAction.Columns("TOVALUE3"), DBNull.Value)
                 Case ActionType.SetLink
                     If value = "" Then
                         value = ""
@@ -706,38 +706,38 @@ Public Class dvWFTransitionActions
                             value = GetPath(value, "N").Split(">")(1)
                         End If
                     End If
-                    gvAction.SetRowCellValue(Convert.ToInt32(13), gvAction.Columns("TOVALUE"), value.ToString)
-                    gvAction.SetRowCellValue(Convert.ToInt32(13), gvAction.Columns("TOVALUE1"), value1)
-                    gvAction.SetRowCellValue(Convert.ToInt32(13), gvAction.Columns("TOVALUE2"), DBNull.Value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(13), gvAction.Columns("TOVALUE3"), DBNull.Value)
+                    gvAction.SetRowCellValue(13, gvAction.Columns("TOVALUE"), value.ToString)
+                    gvAction.SetRowCellValue(13, gvAction.Columns("TOVALUE1"), value1)
+                    gvAction.SetRowCellValue(13, gvAction.Columns("TOVALUE2"), DBNull.Value)
+                    gvAction.SetRowCellValue(13, gvAction.Columns("TOVALUE3"), DBNull.Value)
                 Case ActionType.SetRelation
                     ' value is the comma-separated document id list, and the names come back
                     ' separated by ";". Every "FALSE" in the returned text is replaced with the
                     ' LocationDeleted text.
                     Dim StrDisplayNameList As String = objDB.cmdExecuteScalar("SELECT DBO.WF_GETDOCNAMEPATHLIST('" & value.ToString.Replace("'", "''") & "',';' )", False)
                     If StrDisplayNameList <> "-1" And StrDisplayNameList <> "" Then
-                        gvAction.SetRowCellValue(Convert.ToInt32(12), gvAction.Columns("TOVALUE"), StrDisplayNameList.Replace("FALSE", My.Resources.LocationDeleted))
+                        gvAction.SetRowCellValue(12, gvAction.Columns("TOVALUE"), StrDisplayNameList.Replace("FALSE", My.Resources.LocationDeleted))
                     Else
-                        gvAction.SetRowCellValue(Convert.ToInt32(12), gvAction.Columns("TOVALUE"), "")
+                        gvAction.SetRowCellValue(12, gvAction.Columns("TOVALUE"), "")
                     End If
-                    gvAction.SetRowCellValue(Convert.ToInt32(12), gvAction.Columns("TOVALUE1"), value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(12), gvAction.Columns("TOVALUE2"), DBNull.Value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(12), gvAction.Columns("TOVALUE3"), DBNull.Value)
+                    gvAction.SetRowCellValue(12, gvAction.Columns("TOVALUE1"), value)
+                    gvAction.SetRowCellValue(12, gvAction.Columns("TOVALUE2"), DBNull.Value)
+                    gvAction.SetRowCellValue(12, gvAction.Columns("TOVALUE3"), DBNull.Value)
                 Case ActionType.RenameFile
-                    gvAction.SetRowCellValue(Convert.ToInt32(6), gvAction.Columns("TOVALUE"), value.ToString)
-                    gvAction.SetRowCellValue(Convert.ToInt32(6), gvAction.Columns("TOVALUE1"), DBNull.Value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(6), gvAction.Columns("TOVALUE2"), DBNull.Value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(6), gvAction.Columns("TOVALUE3"), DBNull.Value)
+                    gvAction.SetRowCellValue(6, gvAction.Columns("TOVALUE"), value.ToString)
+                    gvAction.SetRowCellValue(6, gvAction.Columns("TOVALUE1"), DBNull.Value)
+                    gvAction.SetRowCellValue(6, gvAction.Columns("TOVALUE2"), DBNull.Value)
+                    gvAction.SetRowCellValue(6, gvAction.Columns("TOVALUE3"), DBNull.Value)
                 Case ActionType.EmailTemplate
-                    gvAction.SetRowCellValue(Convert.ToInt32(8), gvAction.Columns("TOVALUE"), value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(8), gvAction.Columns("TOVALUE1"), DBNull.Value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(8), gvAction.Columns("TOVALUE2"), DBNull.Value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(8), gvAction.Columns("TOVALUE3"), DBNull.Value)
+                    gvAction.SetRowCellValue(8, gvAction.Columns("TOVALUE"), value)
+                    gvAction.SetRowCellValue(8, gvAction.Columns("TOVALUE1"), DBNull.Value)
+                    gvAction.SetRowCellValue(8, gvAction.Columns("TOVALUE2"), DBNull.Value)
+                    gvAction.SetRowCellValue(8, gvAction.Columns("TOVALUE3"), DBNull.Value)
                 Case ActionType.SetDescription
-                    gvAction.SetRowCellValue(Convert.ToInt32(9), gvAction.Columns("TOVALUE"), value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(9), gvAction.Columns("TOVALUE1"), DBNull.Value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(9), gvAction.Columns("TOVALUE2"), DBNull.Value)
-                    gvAction.SetRowCellValue(Convert.ToInt32(9), gvAction.Columns("TOVALUE3"), DBNull.Value)
+                    gvAction.SetRowCellValue(9, gvAction.Columns("TOVALUE"), value)
+                    gvAction.SetRowCellValue(9, gvAction.Columns("TOVALUE1"), DBNull.Value)
+                    gvAction.SetRowCellValue(9, gvAction.Columns("TOVALUE2"), DBNull.Value)
+                    gvAction.SetRowCellValue(9, gvAction.Columns("TOVALUE3"), DBNull.Value)
             End Select
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
@@ -847,10 +847,10 @@ Public Class dvWFTransitionActions
     Private Sub repIndex_ButtonClick(sender As Object, e As ButtonPressedEventArgs) Handles repIndex.ButtonClick
         Try
             If e.Button.Kind = ButtonPredefines.Combo Then
-                gvAction.SetRowCellValue(Convert.ToInt32(1), gvAction.Columns("TOVALUE1"), "")
-                gvAction.SetRowCellValue(Convert.ToInt32(1), gvAction.Columns("TOVALUE2"), "")
-                gvAction.SetRowCellValue(Convert.ToInt32(1), gvAction.Columns("TOVALUE"), "")
-                gvAction.SetRowCellValue(Convert.ToInt32(1), gvAction.Columns("TOVALUE3"), "")
+                gvAction.SetRowCellValue(1, gvAction.Columns("TOVALUE1"), "")
+                gvAction.SetRowCellValue(1, gvAction.Columns("TOVALUE2"), "")
+                gvAction.SetRowCellValue(1, gvAction.Columns("TOVALUE"), "")
+                gvAction.SetRowCellValue(1, gvAction.Columns("TOVALUE3"), "")
             Else
                 Dim indexTable As New DataTable
                 ' Every property starts unticked with empty values. FLG marks the ones the user
@@ -923,10 +923,10 @@ Public Class dvWFTransitionActions
                             End If
                         End If
                     Next
-                    gvAction.SetRowCellValue(Convert.ToInt32(1), gvAction.Columns("TOVALUE"), strDisplayCtrlList)
-                    gvAction.SetRowCellValue(Convert.ToInt32(1), gvAction.Columns("TOVALUE1"), strPropertyID)
-                    gvAction.SetRowCellValue(Convert.ToInt32(1), gvAction.Columns("TOVALUE2"), strPropertyValue)
-                    gvAction.SetRowCellValue(Convert.ToInt32(1), gvAction.Columns("TOVALUE3"), strDisplaypropertyValue)
+                    gvAction.SetRowCellValue(1, gvAction.Columns("TOVALUE"), strDisplayCtrlList)
+                    gvAction.SetRowCellValue(1, gvAction.Columns("TOVALUE1"), strPropertyID)
+                    gvAction.SetRowCellValue(1, gvAction.Columns("TOVALUE2"), strPropertyValue)
+                    gvAction.SetRowCellValue(1, gvAction.Columns("TOVALUE3"), strDisplaypropertyValue)
                 End If
                 Objform.Dispose()
             End If
@@ -950,17 +950,17 @@ Public Class dvWFTransitionActions
         Try
             If e.Button.Kind = ButtonPredefines.Combo Then
                 If CType(sender, ButtonEdit).Properties.Tag = "C" Then
-                    gvAction.SetRowCellValue(Convert.ToInt32(7), gvAction.Columns("TOVALUE1"), "")
-                    gvAction.SetRowCellValue(Convert.ToInt32(7), gvAction.Columns("TOVALUE"), "")
+                    gvAction.SetRowCellValue(7, gvAction.Columns("TOVALUE1"), "")
+                    gvAction.SetRowCellValue(7, gvAction.Columns("TOVALUE"), "")
                 ElseIf CType(sender, ButtonEdit).Properties.Tag = "M" Then
-                    gvAction.SetRowCellValue(Convert.ToInt32(0), gvAction.Columns("TOVALUE1"), "")
-                    gvAction.SetRowCellValue(Convert.ToInt32(0), gvAction.Columns("TOVALUE"), "")
+                    gvAction.SetRowCellValue(0, gvAction.Columns("TOVALUE1"), "")
+                    gvAction.SetRowCellValue(0, gvAction.Columns("TOVALUE"), "")
                 ElseIf CType(sender, ButtonEdit).Properties.Tag = "E" Then
-                    gvAction.SetRowCellValue(Convert.ToInt32(2), gvAction.Columns("TOVALUE1"), "")
-                    gvAction.SetRowCellValue(Convert.ToInt32(2), gvAction.Columns("TOVALUE"), "")
+                    gvAction.SetRowCellValue(2, gvAction.Columns("TOVALUE1"), "")
+                    gvAction.SetRowCellValue(2, gvAction.Columns("TOVALUE"), "")
                 ElseIf CType(sender, ButtonEdit).Properties.Tag = "L" Then
-                    gvAction.SetRowCellValue(Convert.ToInt32(13), gvAction.Columns("TOVALUE1"), "")
-                    gvAction.SetRowCellValue(Convert.ToInt32(13), gvAction.Columns("TOVALUE"), "")
+                    gvAction.SetRowCellValue(13, gvAction.Columns("TOVALUE1"), "")
+                    gvAction.SetRowCellValue(13, gvAction.Columns("TOVALUE"), "")
                 End If
             Else
                 If CType(sender, ButtonEdit).Properties.Tag = "E" Then
@@ -990,8 +990,8 @@ Public Class dvWFTransitionActions
                             strlocation = IIf(ObjForm.btnBrowseBaseLoc.Text.EndsWith("\"), ObjForm.btnBrowseBaseLoc.Text.Substring(0, ObjForm.btnBrowseBaseLoc.Text.Length - 1), ObjForm.btnBrowseBaseLoc.Text) & "\" & ObjForm.txtDynamicLoc.Text.Trim
                             strLocfullpath = ObjForm.btnBrowseBaseLoc.Text & "♠" & ObjForm.txtDynamicLoc.Text.Trim & strExportOptions
                         End If
-                        gvAction.SetRowCellValue(Convert.ToInt32(2), gvAction.Columns("TOVALUE1"), strLocfullpath)
-                        gvAction.SetRowCellValue(Convert.ToInt32(2), gvAction.Columns("TOVALUE"), strlocation)
+                        gvAction.SetRowCellValue(2, gvAction.Columns("TOVALUE1"), strLocfullpath)
+                        gvAction.SetRowCellValue(2, gvAction.Columns("TOVALUE"), strlocation)
                     End If
                     ObjForm.Dispose()
                 Else
@@ -1023,14 +1023,14 @@ Public Class dvWFTransitionActions
                             strLocfullpath = ObjForm.btnBrowseBaseLoc.Tag & ChrW(9824) & ObjForm.txtDynamicLoc.Text.Trim
                         End If
                         If CType(sender, ButtonEdit).Properties.Tag = "C" Then
-                            gvAction.SetRowCellValue(Convert.ToInt32(7), gvAction.Columns("TOVALUE1"), strLocfullpath)
-                            gvAction.SetRowCellValue(Convert.ToInt32(7), gvAction.Columns("TOVALUE"), strlocation)
+                            gvAction.SetRowCellValue(7, gvAction.Columns("TOVALUE1"), strLocfullpath)
+                            gvAction.SetRowCellValue(7, gvAction.Columns("TOVALUE"), strlocation)
                         ElseIf CType(sender, ButtonEdit).Properties.Tag = "M" Then
-                            gvAction.SetRowCellValue(Convert.ToInt32(0), gvAction.Columns("TOVALUE1"), strLocfullpath)
-                            gvAction.SetRowCellValue(Convert.ToInt32(0), gvAction.Columns("TOVALUE"), strlocation)
+                            gvAction.SetRowCellValue(0, gvAction.Columns("TOVALUE1"), strLocfullpath)
+                            gvAction.SetRowCellValue(0, gvAction.Columns("TOVALUE"), strlocation)
                         ElseIf CType(sender, ButtonEdit).Properties.Tag = "L" Then
-                            gvAction.SetRowCellValue(Convert.ToInt32(13), gvAction.Columns("TOVALUE1"), strLocfullpath)
-                            gvAction.SetRowCellValue(Convert.ToInt32(13), gvAction.Columns("TOVALUE"), strlocation)
+                            gvAction.SetRowCellValue(13, gvAction.Columns("TOVALUE1"), strLocfullpath)
+                            gvAction.SetRowCellValue(13, gvAction.Columns("TOVALUE"), strlocation)
                         End If
                     End If
                     ObjForm.Dispose()
@@ -1052,8 +1052,8 @@ Public Class dvWFTransitionActions
             Try
                 ' Combo clears the rename pattern; the Glyph button opens the placeholder menu.
                 If e.Button.Kind = ButtonPredefines.Combo Then
-                    gvAction.SetRowCellValue(Convert.ToInt32(6), gvAction.Columns("TOVALUE1"), "")
-                    gvAction.SetRowCellValue(Convert.ToInt32(6), gvAction.Columns("TOVALUE"), "")
+                    gvAction.SetRowCellValue(6, gvAction.Columns("TOVALUE1"), "")
+                    gvAction.SetRowCellValue(6, gvAction.Columns("TOVALUE"), "")
 
                 ElseIf e.Button.Kind = ButtonPredefines.Glyph Then
                     Dim b As ButtonEdit = TryCast(sender, ButtonEdit)
@@ -1088,8 +1088,8 @@ Public Class dvWFTransitionActions
     Private Sub repRelateTo_ButtonPressed(sender As Object, e As ButtonPressedEventArgs) Handles repRelateTo.ButtonPressed
         Try
             If e.Button.Kind = ButtonPredefines.Combo Then
-                gvAction.SetRowCellValue(Convert.ToInt32(12), gvAction.Columns("TOVALUE1"), "")
-                gvAction.SetRowCellValue(Convert.ToInt32(12), gvAction.Columns("TOVALUE"), "")
+                gvAction.SetRowCellValue(12, gvAction.Columns("TOVALUE1"), "")
+                gvAction.SetRowCellValue(12, gvAction.Columns("TOVALUE"), "")
             Else
                 ' The last argument is 0 for client use and 1 for server use.
                 If _controlUseAt = UseAt.Client Then
@@ -1099,8 +1099,8 @@ Public Class dvWFTransitionActions
                 End If
                 Dim strRelID As String = "", strRootNodeName As String = DVRootNodeName, strRelName As String = ""
                 ' Existing relations are kept, and new selections are appended after them.
-                Dim strOtherRelIds As String = gvAction.GetRowCellValue(Convert.ToInt32(12), gvAction.Columns("TOVALUE1")).ToString()
-                Dim strOtherRelNames As String = gvAction.GetRowCellValue(Convert.ToInt32(12), gvAction.Columns("TOVALUE")).ToString()
+                Dim strOtherRelIds As String = gvAction.GetRowCellValue(12, gvAction.Columns("TOVALUE1")).ToString()
+                Dim strOtherRelNames As String = gvAction.GetRowCellValue(12, gvAction.Columns("TOVALUE")).ToString()
 
                 If objOpenVault.ShowDialog = DialogResult.OK Then
                     For cnt As Integer = 0 To objOpenVault.arrIDPath.Count - 1
@@ -1141,8 +1141,8 @@ Public Class dvWFTransitionActions
                             strRelName = strOtherRelNames & ";" & strRelName
                         End If
                     End If
-                    gvAction.SetRowCellValue(Convert.ToInt32(12), gvAction.Columns("TOVALUE1"), strRelID)
-                    gvAction.SetRowCellValue(Convert.ToInt32(12), gvAction.Columns("TOVALUE"), strRelName)
+                    gvAction.SetRowCellValue(12, gvAction.Columns("TOVALUE1"), strRelID)
+                    gvAction.SetRowCellValue(12, gvAction.Columns("TOVALUE"), strRelName)
                 End If
                 objOpenVault.Dispose()
 
@@ -1332,7 +1332,7 @@ Public Class dvWFTransitionActions
         Try
             ' Appends the clicked token to the current rename text in row 6. Example: "Inv_"
             ' followed by the YYYYMMDD item gives "Inv_<<YYYYMMDD>>".
-            gvAction.SetRowCellValue(Convert.ToInt32(6), gvAction.Columns("TOVALUE"), gvAction.GetRowCellValue(Convert.ToInt32(6), gvAction.Columns("TOVALUE")) & e.Item.Tag)
+            gvAction.SetRowCellValue(6, gvAction.Columns("TOVALUE"), gvAction.GetRowCellValue(6, gvAction.Columns("TOVALUE")) & e.Item.Tag)
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
                 WriteLogError(LogLocation.Client, ex)
@@ -1345,7 +1345,7 @@ Public Class dvWFTransitionActions
     Private Sub barClear_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles barClear.ItemClick
         Try
             ' Empties only the visible pattern; TOVALUE1 of row 6 is left as it is.
-            gvAction.SetRowCellValue(Convert.ToInt32(6), gvAction.Columns("TOVALUE"), "")
+            gvAction.SetRowCellValue(6, gvAction.Columns("TOVALUE"), "")
         Catch ex As Exception
             If _controlUseAt = UseAt.Client Then
                 WriteLogError(LogLocation.Client, ex)
