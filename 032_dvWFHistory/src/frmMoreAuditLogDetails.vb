@@ -467,7 +467,6 @@ Public Class frmMoreAuditLogDetails
     End Sub
     Private Sub gvInstanceDetails_RowCellStyle(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Grid.RowCellStyleEventArgs) Handles gvInstanceDetails.RowCellStyle
         Try
-            Dim view2 As DevExpress.XtraGrid.Views.Grid.GridView = CType(sender, DevExpress.XtraGrid.Views.Grid.GridView)
             Dim view As DevExpress.XtraGrid.Views.Grid.GridView = CType(sender, DevExpress.XtraGrid.Views.Grid.GridView)
             Dim vi As DevExpress.XtraGrid.Views.Grid.ViewInfo.GridViewInfo = view.GetViewInfo()
             ' A merged cell spans several rows, so it takes the focused appearance when any row
