@@ -19,7 +19,7 @@ Public Class ThumbnailHelper
     Private tempThumbPath As String = Path.GetTempPath() & "\Thumbs\"
     Private Shared defaultHelper As ThumbnailHelper
 
-    Private thumbnails_Renamed As Dictionary(Of String, Image)
+    Private _thumbnails As Dictionary(Of String, Image)
 
     ' The view a thumbnail is made for; it is part of the cache key.
     Public Enum mode As Integer
@@ -41,10 +41,10 @@ Public Class ThumbnailHelper
 
     Protected ReadOnly Property Thumbnails() As Dictionary(Of String, Image)
         Get
-            If thumbnails_Renamed Is Nothing Then
-                thumbnails_Renamed = New Dictionary(Of String, Image)()
+            If _thumbnails Is Nothing Then
+                _thumbnails = New Dictionary(Of String, Image)()
             End If
-            Return thumbnails_Renamed
+            Return _thumbnails
         End Get
     End Property
 
