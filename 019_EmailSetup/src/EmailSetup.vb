@@ -479,7 +479,7 @@ Public Class EmailSetup
                     connection.SmtpHost = strmailserver
                     ' The OAuth2 path always uses strmailserver on port 587 with STARTTLS. It does
                     ' not use txtSMTPName, txtPortNo or chkEnabledSSL.
-                    connection.SmtpPort = 587
+                    connection.SmtpPort = portnumberOauth
                     connection.StartTLS = True
                     connection.SmtpUsername = txtSMTPUserName.Text.Trim()
                     connection.OAuth2AccessToken = json.StringOf("access_token")
