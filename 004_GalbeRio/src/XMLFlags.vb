@@ -204,9 +204,7 @@ Public Class XMLFlags
             Dim swXMLSetting As New System.IO.StringWriter()
             Dim xtwXML As New System.Xml.XmlTextWriter(swXMLSetting)
             xmlUserSetting.WriteTo(xtwXML)
-            Dim AllXML As String = swXMLSetting.ToString()
-
-            Return AllXML
+            Return swXMLSetting.ToString()
 
         Catch ex As Exception
             WriteLog(ex.ToString)
