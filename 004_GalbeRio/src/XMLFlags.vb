@@ -217,13 +217,13 @@ Public Class XMLFlags
     Public Shared Function getXml(ByVal tag As String) As String
         Try
 
-            Dim xListStation As XmlNodeList = xmlUserSetting.GetElementsByTagName(tag.ToLower(Cl))
+            Dim xlistUserSetting As XmlNodeList = xmlUserSetting.GetElementsByTagName(tag.ToLower(Cl))
             ' Reads the first matching element anywhere in the document. "NULL" and a missing tag
             ' both return "", the latter with a log entry.
-            If xListStation.Item(0).InnerText.ToString = "NULL" Then
+            If xlistUserSetting.Item(0).InnerText.ToString = "NULL" Then
                 Return ""
             Else
-                Return (xListStation.Item(0).InnerText.ToString)
+                Return (xlistUserSetting.Item(0).InnerText.ToString)
             End If
         Catch ex As Exception
             WriteLog("TagName: " & tag & " Error:" & ex.ToString)
