@@ -88,13 +88,13 @@ Public Class frmADUserListing
 
         Dim dsUserListing As New DataSet
         WaitCursor()
-        Dim LDAPAddress As New DirectorySearcher
+        Dim searcher As New DirectorySearcher
         Try
             Dim OVUserCount As Integer = objDB.cmdExecuteScalar("SELECT COUNT(*) FROM USERMASTER WHERE DELFLAG='1'", False)
             ADGETDATA()
             ''Chk AD Disable
             If ADEnable Then
-                If GetActiveDirectoryUser(LDAPAddress) Then
+                If GetActiveDirectoryUser(searcher) Then
 
                     'Creating new table
                     Dim col(8) As DataColumn
@@ -157,14 +157,14 @@ Public Class frmADUserListing
                     ' over the flag, since VB treats Nothing as equal to "".
                     If StrQuery = Nothing Or fetchUsingPrincipalContext = False Then
                         If StrQuery = Nothing Then
-                            LDAPAddress.Filter = "(&(objectClass=user)(objectCategory=Person))"
+                            searcher.Filter = "(&(objectClass=user)(objectCategory=Person))"
                         ElseIf fetchUsingPrincipalContext = False Then
-                            LDAPAddress.Filter = StrQuery
+                            searcher.Filter = StrQuery
                         End If
 
                         Dim uid As Integer
                         uid = 0
-                        Using results As SearchResultCollection = LDAPAddress.FindAll()
+                        Using results As SearchResultCollection = searcher.FindAll()
                         For Each srResults As SearchResult In results
                             uid = uid + 1
                             Dim newR As DataRow = dtuser.NewRow
@@ -240,7 +240,7 @@ Public Class frmADUserListing
                     WriteLogError(LogLocation.Server, ex)
             End Select
         Finally
-            LDAPAddress.Dispose()
+            searcher.Dispose()
         End Try
 
     End Function
