@@ -506,7 +506,7 @@ Public Class DVExternalUserControl
                             Next
                             ' The last segment of the backslash-separated ID path is the folder
                             ' ID. For example, "A\B\C" gives "C".
-                            Dim strModID As String = System.IO.Path.GetFileName(frmOpenvault.arrIDPath(0))
+                            Dim strFolderID As String = System.IO.Path.GetFileName(frmOpenvault.arrIDPath(0))
 
                             ' Rejects the pick if it appears in an assigned folder's IDPATH,
                             ' meaning an assigned folder lies beneath it, and focuses that row.
@@ -514,7 +514,7 @@ Public Class DVExternalUserControl
                             ' another.
                             For i As Int16 = 0 To gvList.RowCount - 1
                                 For Each s In gvList.GetRowCellValue(i, "IDPATH").ToString.Split("\")
-                                    If strModID = s Then
+                                    If strFolderID = s Then
                                         XtraMessageBox.Show(Me, Message("EU5"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
                                         gvList.FocusedRowHandle = i
                                         Exit Sub
@@ -524,7 +524,7 @@ Public Class DVExternalUserControl
                             ' LOCATION drops the first segment of the name path, so
                             ' "Root\Sales\2020" becomes "Sales\2020". A path with no backslash is
                             ' kept whole. New rows start with read only.
-                            dtFolderList.Rows.Add(strModID, System.IO.Path.GetFileName(frmOpenvault.arrNamePath(0)), frmOpenvault.arrNamePath(0).ToString.Substring(frmOpenvault.arrNamePath(0).ToString.IndexOf("\") + 1), frmOpenvault.arrIDPath(0), True, False, False)
+                            dtFolderList.Rows.Add(strFolderID, System.IO.Path.GetFileName(frmOpenvault.arrNamePath(0)), frmOpenvault.arrNamePath(0).ToString.Substring(frmOpenvault.arrNamePath(0).ToString.IndexOf("\") + 1), frmOpenvault.arrIDPath(0), True, False, False)
                             dtFolderList.AcceptChanges()
                             FillGrid()
                         End If
@@ -553,17 +553,17 @@ Public Class DVExternalUserControl
                                     End If
                                 Next
                             Next
-                            Dim strModID As String = System.IO.Path.GetFileName(frmOpenvault1.arrIDPath(0))
+                            Dim strFolderID As String = System.IO.Path.GetFileName(frmOpenvault1.arrIDPath(0))
                             For i As Int16 = 0 To gvList.RowCount - 1
                                 For Each s In gvList.GetRowCellValue(i, "IDPATH").ToString.Split("\")
-                                    If strModID = s Then
+                                    If strFolderID = s Then
                                         XtraMessageBox.Show(Me, Message("EU5"), strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
                                         gvList.FocusedRowHandle = i
                                         Exit Sub
                                     End If
                                 Next
                             Next
-                            dtFolderList.Rows.Add(strModID, System.IO.Path.GetFileName(frmOpenvault1.arrNamePath(0)), frmOpenvault1.arrNamePath(0).ToString.Substring(frmOpenvault1.arrNamePath(0).ToString.IndexOf("\") + 1), frmOpenvault1.arrIDPath(0), True, False, False)
+                            dtFolderList.Rows.Add(strFolderID, System.IO.Path.GetFileName(frmOpenvault1.arrNamePath(0)), frmOpenvault1.arrNamePath(0).ToString.Substring(frmOpenvault1.arrNamePath(0).ToString.IndexOf("\") + 1), frmOpenvault1.arrIDPath(0), True, False, False)
                             dtFolderList.AcceptChanges()
                             FillGrid()
                         End If
