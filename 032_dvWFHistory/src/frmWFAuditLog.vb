@@ -15,7 +15,7 @@ Public Class frmWFAuditLog
         InitializeComponent()
         ' User default 96 holds "width,height", as written on close at 1111. If either stored
         ' value is below 1029 x 630, both are reset. For example, "1200,500" opens at 1029 x 630.
-        Dim strFormSize As String = objUserDefaults.GetTagCodeValue(96)
+        Dim strFormSize As String = objUserDefaults.GetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.WFAuditLogBounds)
         If strFormSize Is Nothing OrElse strFormSize = "" Then
             Me.Width = 1029
             Me.Height = 630
@@ -40,7 +40,7 @@ Public Class frmWFAuditLog
     Public Sub New(ByVal s As String)
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
-        Dim strFormSize As String = objUserDefaults.GetTagCodeValue(96)
+        Dim strFormSize As String = objUserDefaults.GetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.WFAuditLogBounds)
         If strFormSize Is Nothing OrElse strFormSize = "" Then
             Me.Width = 955
             Me.Height = 630
@@ -440,7 +440,7 @@ Public Class frmWFAuditLog
             gvEvents.Columns("DAYSTAKEN").VisibleIndex = 8
             ' Saved widths must hold at least nine comma-separated integers, in the order written
             ' at 1097.
-            Dim strWidths As String = objUserDefaults.GetTagCodeValue(98)
+            Dim strWidths As String = objUserDefaults.GetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.WFAuditLogColumnWidths)
 
             If strWidths Is Nothing OrElse strWidths = "" Then
                 gvEvents.Columns("WFNAME").Width = 140
@@ -778,7 +778,7 @@ Public Class frmWFAuditLog
             Dim View As GridView = TryCast(sender, GridView)
             Dim strWidths As String
             strWidths = CStr(View.Columns("WFNAME").Width) & "," & CStr(View.Columns("DOCNAMES").Width) & "," & CStr(View.Columns("STEPNAME").Width) & "," & CStr(View.Columns("TRANSITIONNAME").Width) & "," & CStr(View.Columns("ACTIONDATE").Width) & "," & CStr(View.Columns("ACTIONBY").Width) & "," & CStr(View.Columns("COMMENTS").Width) & "," & CStr(View.Columns("ASSIGNEDDATE").Width) & "," & CStr(View.Columns("DAYSTAKEN").Width)
-            objUserDefaults.SetTagCodeValue(98, strWidths)
+            objUserDefaults.SetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.WFAuditLogColumnWidths, strWidths)
         Catch ex As Exception
 
             If ControlUseAtMain = UseAt.client Then
@@ -792,7 +792,7 @@ Public Class frmWFAuditLog
     Private Sub frmWFAuditLog_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         Try
             ' Saved as "width,height" and read by both constructors.
-            objUserDefaults.SetTagCodeValue(96, Me.Width & "," & Me.Height)
+            objUserDefaults.SetTagCodeValue(JalraVex.MelranexUserSettings.UserSettings.UserProperty.WFAuditLogBounds, Me.Width & "," & Me.Height)
         Catch ex As Exception
 
             If ControlUseAtMain = UseAt.client Then
