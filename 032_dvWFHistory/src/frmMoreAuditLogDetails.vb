@@ -445,17 +445,17 @@ Public Class frmMoreAuditLogDetails
     Private Sub gvInstanceDetails_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles gvInstanceDetails.MouseUp
         Try
             Dim view As DevExpress.XtraGrid.Views.Grid.GridView = TryCast(sender, DevExpress.XtraGrid.Views.Grid.GridView)
-            Dim e1 As New DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitInfo
+            Dim hitInfo As New DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitInfo
             ' The hit test uses the mouse position within the detail view to find the clicked
             ' column and row.
-            e1 = view.CalcHitInfo(New System.Drawing.Point(DevExpress.Utils.DXMouseEventArgs.GetMouseArgs(e).X, DevExpress.Utils.DXMouseEventArgs.GetMouseArgs(e).Y))
+            hitInfo = view.CalcHitInfo(New System.Drawing.Point(DevExpress.Utils.DXMouseEventArgs.GetMouseArgs(e).X, DevExpress.Utils.DXMouseEventArgs.GetMouseArgs(e).Y))
             ''To open list box on click on cell
-            If e1.Column Is view.Columns.Item("ATTACHEDDOCS") And e1.RowHandle >= 0 Then
+            If hitInfo.Column Is view.Columns.Item("ATTACHEDDOCS") And hitInfo.RowHandle >= 0 Then
                 ' RowHandle must be 0 or greater, so negative handles, such as headers and special
                 ' rows, never open the popup.
-                btndocsAttached_Click(view, e1.RowHandle, e.Location)
-            ElseIf e1.Column Is view.Columns.Item("REFEREDDOCS") And e1.RowHandle >= 0 Then
-                btndocsRefered_Click(view, e1.RowHandle, e.Location)
+                btndocsAttached_Click(view, hitInfo.RowHandle, e.Location)
+            ElseIf hitInfo.Column Is view.Columns.Item("REFEREDDOCS") And hitInfo.RowHandle >= 0 Then
+                btndocsRefered_Click(view, hitInfo.RowHandle, e.Location)
             End If
         Catch ex As Exception
             If ControlUseAtMain = UseAt.client Then
