@@ -642,7 +642,7 @@ Public Class dvWFTransitionActions
                     If sIndexNameList <> "-1" And sIndexNameList <> "" Then
                         Dim sTypeNameList As String = objDB.cmdExecuteScalar("SELECT DBO.WF_GETINDEXTYPELIST('" & value.ToString.Replace("'", "''") & "')", False)
                         Dim arrIndexName As String() = sIndexNameList.Split(",")
-                        Dim arrUSerGroup As String = ""
+                        Dim strUserGroupName As String = ""
                         ' The values in value1 are paired by position with the names and types, so
                         ' all three lists must have the same count and order. Example: names
                         ' "Client,Owner", types "TEXT,USERGROUP" and values "Acme♠UR01" give
@@ -653,14 +653,14 @@ Public Class dvWFTransitionActions
                                 ' A USERGROUP value holds a user id (UR prefix) or a group id (GR
                                 ' prefix), and it is shown by name.
                                 If strArrIndexSplit(i).StartsWith("UR") Then
-                                    arrUSerGroup = objDB.cmdExecuteScalar("SELECT FULLNAME FROM USERMASTER WHERE USERID='" & strArrIndexSplit(i).Replace("'", "''") & "'", False)
+                                    strUserGroupName = objDB.cmdExecuteScalar("SELECT FULLNAME FROM USERMASTER WHERE USERID='" & strArrIndexSplit(i).Replace("'", "''") & "'", False)
                                 ElseIf strArrIndexSplit(i).StartsWith("GR") Then
-                                    arrUSerGroup = objDB.cmdExecuteScalar("SELECT GROUPNAME FROM GROUPMASTER WHERE GROUPID='" & strArrIndexSplit(i).Replace("'", "''") & "'", False)
+                                    strUserGroupName = objDB.cmdExecuteScalar("SELECT GROUPNAME FROM GROUPMASTER WHERE GROUPID='" & strArrIndexSplit(i).Replace("'", "''") & "'", False)
                                 End If
                                 If i = 0 Then
-                                    StrDiplayIndexName = arrIndexName(i) & " = " & arrUSerGroup
+                                    StrDiplayIndexName = arrIndexName(i) & " = " & strUserGroupName
                                 Else
-                                    StrDiplayIndexName = StrDiplayIndexName & "; " & arrIndexName(i) & " = " & arrUSerGroup
+                                    StrDiplayIndexName = StrDiplayIndexName & "; " & arrIndexName(i) & " = " & strUserGroupName
                                 End If
                             Else
                                 If i = 0 Then
