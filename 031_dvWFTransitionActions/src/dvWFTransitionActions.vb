@@ -865,11 +865,11 @@ Public Class dvWFTransitionActions
                     Dim strIndexId_arr As String() = drAction("TOVALUE1").ToString.Split(",")
                     Dim strIndexValue_arr As String() = drAction("TOVALUE2").Split("♠")
                     For inC As Int16 = 0 To strIndexId_arr.Length - 1
-                        Dim strArr() As DataRow = indexTable.Select("PROPERTYID='" & strIndexId_arr(inC).Replace("'", "''") & "'")
-                        If strArr.Length > 0 Then
-                            strArr(0).Item("PROPERTYVALUE") = strIndexValue_arr(inC)
-                            strArr(0).Item("DTPROPERTYVALUE") = strIndexValue_arr(inC)
-                            strArr(0).Item("FLG") = True
+                        Dim drProperty() As DataRow = indexTable.Select("PROPERTYID='" & strIndexId_arr(inC).Replace("'", "''") & "'")
+                        If drProperty.Length > 0 Then
+                            drProperty(0).Item("PROPERTYVALUE") = strIndexValue_arr(inC)
+                            drProperty(0).Item("DTPROPERTYVALUE") = strIndexValue_arr(inC)
+                            drProperty(0).Item("FLG") = True
                         End If
                     Next
                 End If
