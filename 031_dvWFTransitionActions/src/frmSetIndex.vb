@@ -438,9 +438,9 @@ Public Class frmSetIndex
                 With LKPedit.Properties
                     Dim dtLkp1 As DataTable = .DataSource
                     If dtLkp1.Rows.Count = 0 Then
-                        strPID = CType(1, String)
+                        strPID = "1"
                     Else
-                        strPID = CType(11111, String)
+                        strPID = "11111"
                         ' Text already present as P1, compared with its apostrophes doubled, is
                         ' not added again.
                         Dim s = dtLkp1.AsEnumerable(). _
