@@ -112,7 +112,7 @@ Public Class DVUserLog
             ' the LOGIN reset.
             Dim Id As String = CType(gvUserList.GetRowCellValue(gvUserList.FocusedRowHandle, gvUserList.Columns(5)), String)
             Dim CompName As String = gvUserList.GetRowCellValue(gvUserList.FocusedRowHandle, gvUserList.Columns(1)).ToString()
-            Dim LocalCompName As String = My.Computer.Name.ToString()
+            Dim LocalCompName As String = My.Computer.Name
             If Id.StartsWith("UR") Then
                 ' The confirmation is asked only while LOGIN is "1". Otherwise the connection is
                 ' cleared without asking.
