@@ -26,7 +26,7 @@ Public Class CaptureEditorsTests
     Public Sub TheProfileListOpensAfterAFolderIsPicked()
         Dim name As String = "e" & Guid.NewGuid.ToString("N").Substring(0, 8), folderId As String = "FP" & name.Substring(1, 8)
         SqlServerFixture.Scalar("INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME) VALUES (@p0,@p1)", folderId, name)
-        ' the profile Email of a new database (other tests empty the profiles)
+        ' the profile Email of a new database (other tests may have emptied the profiles)
         If CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM PROFILE WHERE PROFILENAME='Email'")) = 0 Then SqlServerFixture.Scalar("INSERT INTO PROFILE (PROFILEID,PROFILENAME) VALUES ('PF0974','Email')")
         Dim f As frmServer = Open("frmServer_trvLeft_Node35")
         Dim shown As New List(Of String)
@@ -67,7 +67,12 @@ Public Class CaptureEditorsTests
                                      End Sub)
             Click(f, "btnEmailSave")
         End Using
-        Assert.Equal({"True|Email", "True|Email"}, shown)
+        ' each list opened and offers the profile Email (other tests' profiles may stand beside it)
+        Assert.Equal(2, shown.Count)
+        For Each list As String In shown
+            Assert.StartsWith("True|", list)
+            Assert.Contains("Email", list.Substring(5).Split(","c))
+        Next
         Dim profile As String = CStr(SqlServerFixture.Scalar("SELECT PROFILEID FROM PROFILE WHERE PROFILENAME='Email'"))
         For Each col As String In {"EMAILBODYSAVELOCATION", "ATTACHMENTSAVELOCATION", "EMAILPROFILEID", "ATTACHMENTPROFILEID"}
             Assert.StartsWith(If(col.EndsWith("ID"), profile, folderId), SqlServerFixture.Scalar("SELECT " & col & " FROM EMAILCAPTUREFILLING WHERE RULEFILLINGID IN (SELECT RULEFILLINGID FROM EMAILCAPTURERULEFILLING " &
@@ -103,6 +108,7 @@ Public Class CaptureEditorsTests
                                            Dim tree As TreeView = Boxes.Find(Of TreeView)(d, "trvProperty")
                                            Assert.True(tree.CheckBoxes)
                                            For Each n As TreeNode In tree.Nodes.Cast(Of TreeNode).Where(Function(x) x.Text = "Subject" OrElse x.Text = "To")
+                                               n.EnsureVisible()
                                                Dim m As New MouseEventArgs(MouseButtons.Left, 1, n.Bounds.Left - 8, n.Bounds.Top + n.Bounds.Height \ 2, 0)
                                                For Each ev As String In {"OnMouseDown", "OnMouseUp"}
                                                    GetType(Control).GetMethod(ev, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tree, {m})
