@@ -1,4 +1,5 @@
 using System.Collections.Generic;
+using System.Linq;
 using System.Net;
 using System.Net.Http;
 using System.Text.RegularExpressions;
@@ -33,9 +34,12 @@ namespace EvlaVia.Tests
         {
             var http = Session("ADMIN");
             string form = http.GetStringAsync(site.Url + "Flag.aspx").Result;
-            string page = Post(http, "Flag.aspx", form, new Dictionary<string, string> { { "__EVENTARGUMENT", "Save" }, { "txtName", "Urgent" }, { "cmbFlag", "3" }, { "hdnstrRecMode", "Save" } });
+            // an icon of the list no status has yet (the page refuses an icon a status already has, and other tests' statuses take icons too)
+            string icon = Regex.Matches(Regex.Match(form, "name=\"cmbFlag\".*?</select>", RegexOptions.Singleline).Value, "value=\"([^\"]+)\"").Cast<Match>()
+                .Select(m => m.Groups[1].Value).First(i => Sql("SELECT COUNT(*) FROM FLAGMASTER WHERE FLAGIMAGEID = " + i).ToString() == "0");
+            string page = Post(http, "Flag.aspx", form, new Dictionary<string, string> { { "__EVENTARGUMENT", "Save" }, { "txtName", "Urgent" }, { "cmbFlag", icon }, { "hdnstrRecMode", "Save" } });
             Assert.Matches("<td[^>]*>Urgent</td>", page);
-            Assert.Equal(3, System.Convert.ToInt32(Sql("SELECT FLAGIMAGEID FROM FLAGMASTER WHERE FLGNAME = 'Urgent'")));
+            Assert.Equal(icon, Sql("SELECT FLAGIMAGEID FROM FLAGMASTER WHERE FLGNAME = 'Urgent'").ToString());
             // the status editor (FlagEntry) refuses a status without an icon: its list has none chosen until one is picked
             Assert.Contains("Please choose an icon", Post(http, "FlagEntry.aspx", http.GetStringAsync(site.Url + "FlagEntry.aspx").Result, new Dictionary<string, string> { { "__EVENTARGUMENT", "Save" }, { "txtStatusName", "Waiting" } }));
         }
