@@ -88,7 +88,7 @@ namespace EvlaVia.Tests
             string main = Get("Main.aspx");
             Assert.Matches("\"CloseUp\":\"[^\"]*FlagEntry[^\"]*UpdateContextMenu##TOUPDATE", main);
             string entry = Get("FlagEntry.aspx");
-            string icon = System.Text.RegularExpressions.Regex.Match(entry, "<option[^>]*value=\"([^\"]+)\"[^>]*>[^<]*</option>\\s*</select>").Groups[1].Value;   // the list's last icon (PagesMenusTests takes its first)
+            string icon = System.Text.RegularExpressions.Regex.Match(entry, "<option[^>]*value=\"([^\"]+)\"[^>]*>[^<]*</option>\\s*</select>").Groups[1].Value;   // the list's last icon (PagesMenusTests takes the first one no status has)
             Post("FlagEntry.aspx", entry, "__EVENTARGUMENT", "Save", "txtStatusName", "Signed50", "cmbFlag", icon);
             Assert.Contains("data-item-name=\"FLGDV##" + Sql("SELECT FLAGID FROM FLAGMASTER WHERE FLGNAME = 'Signed50'") + "##", Post("Main.aspx", main, "__EVENTARGUMENT", "UpdateContextMenu##TOUPDATE"));
         }
