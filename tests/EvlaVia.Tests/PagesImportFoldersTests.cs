@@ -63,19 +63,19 @@ namespace EvlaVia.Tests
         [Fact]
         public void ACabinetIsCreatedListedAndRenamedAndItsNameIsNotTakenTwice()
         {
-            NewCabinet("Invoices");
-            Match cabinet = Regex.Match(RootListing(), "data-key=\"(FD\\d{8})\"><a[^>]*>Invoices</a>");
+            NewCabinet("Vouchers");   // the page refuses a name a root folder has, so the cabinets here take names no other test's root folders have
+            Match cabinet = Regex.Match(RootListing(), "data-key=\"(FD\\d{8})\"><a[^>]*>Vouchers</a>");
             Assert.True(cabinet.Success);
             string id = cabinet.Groups[1].Value;
 
             // a second cabinet of the same name is refused with the page's message
-            Assert.Contains("already exists.", NewCabinet("invoices"));
-            Assert.Single(Regex.Matches(RootListing(), ">[Ii]nvoices</a>"));
+            Assert.Contains("already exists.", NewCabinet("vouchers"));
+            Assert.Single(Regex.Matches(RootListing(), ">[Vv]ouchers</a>"));
 
-            string url = "Rename.aspx?FID=" + WebUtility.UrlEncode(id + "*false*Invoices");
+            string url = "Rename.aspx?FID=" + WebUtility.UrlEncode(id + "*false*Vouchers");
             string form = http.GetStringAsync(site.Url + url).Result;
-            Post(url, form, new Dictionary<string, string> { { "txtRename", "Bills" }, { "btnOK", "" } });
-            Assert.Matches("data-key=\"" + id + "\"><a[^>]*>Bills</a>", RootListing());
+            Post(url, form, new Dictionary<string, string> { { "txtRename", "Payslips" }, { "btnOK", "" } });
+            Assert.Matches("data-key=\"" + id + "\"><a[^>]*>Payslips</a>", RootListing());
         }
 
         [Fact]
@@ -84,11 +84,11 @@ namespace EvlaVia.Tests
             // the page's alert tab: check-ins mailed weekly on the day chosen in the form's list (posted as its option's value)
             string form = http.GetStringAsync(site.Url + "NewCabinet.aspx").Result;
             string wednesday = Regex.Match(form, "<option value=\"([^\"]*)\"[^>]*>\\s*Wednesday").Groups[1].Value;
-            Post("NewCabinet.aspx", form, new Dictionary<string, string> { { "txtCabName", "Deeds" }, { "txtCabDesc", "Deeds" },
-                { "cabinetIcon", "1" }, { "blnAuditSettingCheck", "0" }, { "blnEmailAlertSettingCheck", "1" }, { "txtEmailAlertName", "Deeds watch" },
+            Post("NewCabinet.aspx", form, new Dictionary<string, string> { { "txtCabName", "Charters" }, { "txtCabDesc", "Charters" },
+                { "cabinetIcon", "1" }, { "blnAuditSettingCheck", "0" }, { "blnEmailAlertSettingCheck", "1" }, { "txtEmailAlertName", "Charters watch" },
                 { "txtUserEmail", "admin@example.com" }, { "cbAlertFrequency", "Weekly" }, { "cmbDay", wednesday }, { "teAlert_at", "10:30" },
                 { "chkAlert_CheckIn", "chkAlert_CheckIn" }, { "__EVENTTARGET", "" }, { "__EVENTARGUMENT", "Finish" } });
-            string id = Regex.Match(RootListing(), "data-key=\"(FD\\d{8})\"><a[^>]*>Deeds</a>").Groups[1].Value;
+            string id = Regex.Match(RootListing(), "data-key=\"(FD\\d{8})\"><a[^>]*>Charters</a>").Groups[1].Value;
             Assert.Equal("Weekly|4|1|0", site.Sql("SELECT F.FREQUENCYTYPE + '|' + CONVERT(VARCHAR(5), F.FREQUENCYDAY) + '|' + SUBSTRING(S.ALERTFLG, 8, 1) + '|' + SUBSTRING(S.ALERTFLG, 9, 1) " +
                 "FROM EMAILALERTSETTINGS S INNER JOIN EMAILALERTFREQUENCY F ON F.EMAILALERTID = S.EMAILALERTID WHERE S.FILEFOLDERID = '" + id + "'"));
 
@@ -98,7 +98,7 @@ namespace EvlaVia.Tests
             Assert.Matches("<input[^>]*name=\"chkAlert_CheckIn\"[^>]*checked", tab);
             Assert.DoesNotMatch("<input[^>]*name=\"chkAlert_CheckOut\"[^>]*checked", tab);
             Assert.Matches("<option value=\"4\" selected=\"selected\">\\s*Wednesday", tab);
-            Assert.Matches("<input[^>]*value=\"Deeds watch\"[^>]*name=\"txtEmailAlertName\"", tab);
+            Assert.Matches("<input[^>]*value=\"Charters watch\"[^>]*name=\"txtEmailAlertName\"", tab);
         }
 
         [Fact]
