@@ -41,7 +41,9 @@ namespace EvlaVia.Tests
         [Fact]
         public void ANewGroupKeepsItsRightsWhenTheFirstListedUserIsReadOnly()
         {
-            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR0132', 'AAREADER', PASSWARD, '1', 1, 1, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            // the next user id, as the user pages number their users (a fixed one can be one they already gave another test's user)
+            object user = Sql("SELECT 'UR' + RIGHT('0000' + CAST(MAX(CAST(SUBSTRING(USERID, 3, 4) AS INT)) + 1 AS VARCHAR(4)), 4) FROM USERMASTER");
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT '" + user + "', 'AAREADER', PASSWARD, '1', 1, 1, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
             try
             {
                 Login();
@@ -50,7 +52,7 @@ namespace EvlaVia.Tests
                 Assert.Equal("False", Sql("SELECT READONLYGROUP FROM GROUPMASTER WHERE GROUPNAME = 'Editors132'")?.ToString());
                 Assert.StartsWith("Y", Sql("SELECT GROUPRIGHT FROM GROUPMASTER WHERE GROUPNAME = 'Editors132'").ToString());
             }
-            finally { Sql("DELETE FROM USERMASTER WHERE USERID = 'UR0132'"); }
+            finally { Sql("DELETE FROM USERMASTER WHERE USERID = '" + user + "'"); }
         }
 
         [Fact]
