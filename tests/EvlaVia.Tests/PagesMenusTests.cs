@@ -1,8 +1,6 @@
 using System.Collections.Generic;
-using System.Linq;
 using System.Net.Http;
 using System.Text;
-using System.Text.RegularExpressions;
 using Xunit;
 
 namespace EvlaVia.Tests
@@ -98,8 +96,7 @@ namespace EvlaVia.Tests
             Assert.Contains("data-item-name=\"TINewStatus\"", main);
             Assert.DoesNotContain("Index was out of range", main);
             string entry = Get("FlagEntry.aspx");   // an icon no status has yet (the list offers them all, and other tests' statuses take icons too)
-            string icon = Regex.Matches(Regex.Match(entry, "name=\"cmbFlag\".*?</select>", RegexOptions.Singleline).Value, "value=\"([^\"]+)\"").Cast<Match>()
-                .Select(m => m.Groups[1].Value).First(i => Sql("SELECT COUNT(*) FROM FLAGMASTER WHERE FLAGIMAGEID = " + i).ToString() == "0");
+            string icon = FreeStatusIcon(entry);
             Post("FlagEntry.aspx", entry, "__EVENTARGUMENT", "Save", "txtStatusName", "Reviewed41", "cmbFlag", icon);
             object id = Sql("SELECT FLAGID FROM FLAGMASTER WHERE FLGNAME = 'Reviewed41'");
             Assert.NotNull(id);

@@ -1,5 +1,4 @@
 using System.Collections.Generic;
-using System.Linq;
 using System.Net;
 using System.Net.Http;
 using System.Text.RegularExpressions;
@@ -35,8 +34,7 @@ namespace EvlaVia.Tests
             var http = Session("ADMIN");
             string form = http.GetStringAsync(site.Url + "Flag.aspx").Result;
             // an icon of the list no status has yet (the page refuses an icon a status already has, and other tests' statuses take icons too)
-            string icon = Regex.Matches(Regex.Match(form, "name=\"cmbFlag\".*?</select>", RegexOptions.Singleline).Value, "value=\"([^\"]+)\"").Cast<Match>()
-                .Select(m => m.Groups[1].Value).First(i => Sql("SELECT COUNT(*) FROM FLAGMASTER WHERE FLAGIMAGEID = " + i).ToString() == "0");
+            string icon = FreeStatusIcon(form);
             string page = Post(http, "Flag.aspx", form, new Dictionary<string, string> { { "__EVENTARGUMENT", "Save" }, { "txtName", "Urgent" }, { "cmbFlag", icon }, { "hdnstrRecMode", "Save" } });
             Assert.Matches("<td[^>]*>Urgent</td>", page);
             Assert.Equal(icon, Sql("SELECT FLAGIMAGEID FROM FLAGMASTER WHERE FLGNAME = 'Urgent'").ToString());

@@ -32,6 +32,10 @@ namespace EvlaVia.Tests
 
         protected object Sql(string sql) => site.Sql(sql);
 
+        /// <summary>The first icon of a status form's list (cmbFlag) that no status has yet: the pages refuse an icon a status has.</summary>
+        protected string FreeStatusIcon(string html) => Regex.Matches(Regex.Match(html, "name=\"cmbFlag\".*?</select>", RegexOptions.Singleline).Value, "value=\"([^\"]+)\"").Cast<Match>()
+            .Select(m => m.Groups[1].Value).First(i => Sql("SELECT COUNT(*) FROM FLAGMASTER WHERE FLAGIMAGEID = " + i).ToString() == "0");
+
         protected static string Field(string html, string name) { var m = Regex.Match(html, "name=\"" + Regex.Escape(name) + "\"[^>]*value=\"([^\"]*)\""); return m.Success ? WebUtility.HtmlDecode(m.Groups[1].Value) : ""; }
 
         protected string Get(string page) => http.GetStringAsync(site.Url + page).Result;

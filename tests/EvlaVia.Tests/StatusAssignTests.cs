@@ -19,8 +19,7 @@ namespace EvlaVia.Tests
             Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00001053', 'lease.txt', 'FD00001053', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x61626364, 'N')");
             LoginToExplorer();
             string entry = Get("FlagEntry.aspx");
-            string icon = Regex.Matches(Regex.Match(entry, "name=\"cmbFlag\".*?</select>", RegexOptions.Singleline).Value, "value=\"([^\"]+)\"").Cast<Match>()
-                .Select(m => m.Groups[1].Value).First(i => Sql("SELECT COUNT(*) FROM FLAGMASTER WHERE FLAGIMAGEID = " + i).ToString() == "0");   // an icon no status has
+            string icon = FreeStatusIcon(entry);   // an icon no status has
             Post("ConfigWorkflowSecurity.aspx", Get("ConfigWorkflowSecurity.aspx"), "__EVENTARGUMENT", "Update_GvSecurity##N##GR0000##Everyone##YNYNNNNNNNNN");
             Post("FlagEntry.aspx", entry, "__EVENTARGUMENT", "Save", "txtStatusName", "Leased105", "cmbFlag", icon, "chkDocSecurity", "chkDocSecurity", "rdSecurity", "0");
             object id = Sql("SELECT FLAGID FROM FLAGMASTER WHERE FLGNAME = 'Leased105'");
@@ -37,8 +36,7 @@ namespace EvlaVia.Tests
             Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG, LINKTO) VALUES ('FL00001302', 'deed link.txt', 'FD00001301', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x61626364, 'N', 'FL00001301')");
             LoginToExplorer();
             string entry = Get("FlagEntry.aspx");
-            string icon = Regex.Matches(Regex.Match(entry, "name=\"cmbFlag\".*?</select>", RegexOptions.Singleline).Value, "value=\"([^\"]+)\"").Cast<Match>()
-                .Select(m => m.Groups[1].Value).First(i => Sql("SELECT COUNT(*) FROM FLAGMASTER WHERE FLAGIMAGEID = " + i).ToString() == "0");
+            string icon = FreeStatusIcon(entry);
             Post("FlagEntry.aspx", entry, "__EVENTARGUMENT", "Save", "txtStatusName", "Signed130", "cmbFlag", icon, "rdSecurity", "0");
             object id = Sql("SELECT FLAGID FROM FLAGMASTER WHERE FLGNAME = 'Signed130'");
             string main = Post("Main.aspx", Get("Main.aspx"), "__EVENTARGUMENT", "FillGrid_EXPLORERMODE##", "TreeMain", "FD00001301|0");

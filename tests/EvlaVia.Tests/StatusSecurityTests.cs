@@ -17,8 +17,7 @@ namespace EvlaVia.Tests
             LoginToExplorer();
             string entry = Get("FlagEntry.aspx");
             Assert.Contains("_GeneralWindowNoRefresh.SetContentUrl('ConfigWorkflowSecurity.aspx')", entry);
-            string icon = Regex.Matches(Regex.Match(entry, "name=\"cmbFlag\".*?</select>", RegexOptions.Singleline).Value, "value=\"([^\"]+)\"").Cast<Match>()
-                .Select(m => m.Groups[1].Value).First(i => Sql("SELECT COUNT(*) FROM FLAGMASTER WHERE FLAGIMAGEID = " + i).ToString() == "0");   // an icon no status has
+            string icon = FreeStatusIcon(entry);   // an icon no status has
             Post("ConfigWorkflowSecurity.aspx", Get("ConfigWorkflowSecurity.aspx"), "__EVENTARGUMENT", "Update_GvSecurity##N##GR0000##Everyone##YNYNNNNNNNNN");
             Post("FlagEntry.aspx", entry, "__EVENTARGUMENT", "Save", "txtStatusName", "Secured105", "cmbFlag", icon, "chkDocSecurity", "chkDocSecurity", "rdSecurity", "0");
             object id = Sql("SELECT FLAGID FROM FLAGMASTER WHERE FLGNAME = 'Secured105'");
