@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="true" Inherits="EvlaVia.SignRequest.SignReq_AdrsBook" %>
 <%@ Register Assembly="DevExpress.Web.Stub" Namespace="DevExpress.Web" TagPrefix="dx" %>
-<%-- The signature requests' address book (SignReq_AdrsBook.aspx?USERID=<user>): the user's saved e-mail addresses in gdEmailList; the post-back "DEL_EMAIL<id>" deletes one. --%>
+<%-- The signature requests' address book (SignReq_AdrsBook.aspx): the signed-in user's saved e-mail addresses in gdEmailList; the post-back "DEL_EMAIL<id>" deletes one. --%>
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server"><title>Address book</title><link rel="stylesheet" href="../css/site.css" /></head>

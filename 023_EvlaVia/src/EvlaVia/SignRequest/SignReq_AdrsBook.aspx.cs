@@ -18,6 +18,7 @@ namespace EvlaVia.SignRequest
         {
             try
             {
+                Common.CheckUserLogin(false);
                 if (!IsPostBack)
                 {
                     FillGrid();
@@ -29,7 +30,7 @@ namespace EvlaVia.SignRequest
                         int id1 = Convert.ToInt32(Request[postEventArgumentID].Replace("DEL_EMAIL", "").Trim());
                         JalraVex.EMAILCOLLECTION objEMAILCOLLECTION = new JalraVex.EMAILCOLLECTION();
                         objEMAILCOLLECTION.ID = id1;
-                        objEMAILCOLLECTION.USERID = Request["USERID"].ToString();
+                        objEMAILCOLLECTION.USERID = clsAppSetting.ApplicationSetting.UserID;
                         objEMAILCOLLECTION.EMAILID = "";
                         objEMAILCOLLECTION.ENAME = "";
                         objEMAILCOLLECTION.VISIBILITY = false;
@@ -122,7 +123,7 @@ namespace EvlaVia.SignRequest
         }
         private void FillGrid()
         {
-            DataSet ds = GETEMAILCOLLECTION(Request["USERID"].ToString(), "", "", "");
+            DataSet ds = GETEMAILCOLLECTION(clsAppSetting.ApplicationSetting.UserID, "", "", "");
             ViewState["DSEMAILCOL"] = ds;
             gdEmailList.DataSource = ds.Tables[0];
             gdEmailList.DataBind();
