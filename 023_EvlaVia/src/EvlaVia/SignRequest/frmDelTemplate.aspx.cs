@@ -24,7 +24,7 @@ namespace EvlaVia.SignRequest
                     try
                     {
                     DataTable dtFolder = new DataTable();
-                    string securityId = Request["userid"].ToString();
+                    string securityId = clsAppSetting.ApplicationSetting.UserID;
                     //TEMPLATEID	TEMPLATENAME
                     if (!Common.IsAdmin(securityId))
                         dtFolder = objDbOp.cmdDataTable("SELECT TEMPLATEID,TEMPLATENAME FROM SIGNREQUEST_TEMPLATE WHERE SECURITY='0' OR USERID='" + securityId.Replace("'", "''") + "'");
