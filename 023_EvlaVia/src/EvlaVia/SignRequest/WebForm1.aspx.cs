@@ -51,7 +51,7 @@ namespace EvlaVia.SignRequest
                     { subtokenid = Request["subtokenid"].ToString(); }
                     if (subtokenid == "")
                     {
-                        string log = "window.open('Success.aspx?nextrecp=-1&tokenid=" + tokenid + "', '_self')";
+                        string log = "window.open('Success.aspx?nextrecp=-1&tokenid=" + System.Web.HttpUtility.UrlEncode(tokenid) + "', '_self')";
                         ScriptManager.RegisterClientScriptBlock(this, this.GetType(), "", log, true);
                         return;
                     }
@@ -63,13 +63,13 @@ namespace EvlaVia.SignRequest
                     IsVoided = data[4];
                     if (blnIsExpired == true || IsVoided == "3")
                     {
-                        string log1 = "window.open('Success.aspx?nextrecp=expired&tokenid=" + tokenid + "&subtokenid=" + subtokenid + "', '_self')";
+                        string log1 = "window.open('Success.aspx?nextrecp=expired&tokenid=" + System.Web.HttpUtility.UrlEncode(tokenid) + "&subtokenid=" + System.Web.HttpUtility.UrlEncode(subtokenid) + "', '_self')";
                         ScriptManager.RegisterClientScriptBlock(this, this.GetType(), "", log1, true);
                         return;
                     }
                     if (SignStatus == "3")
                     {
-                        string log1 = "window.open('Success.aspx?nextrecp=signed&tokenid=" + tokenid + "&subtokenid=" + subtokenid + "', '_self')";
+                        string log1 = "window.open('Success.aspx?nextrecp=signed&tokenid=" + System.Web.HttpUtility.UrlEncode(tokenid) + "&subtokenid=" + System.Web.HttpUtility.UrlEncode(subtokenid) + "', '_self')";
                         ScriptManager.RegisterClientScriptBlock(this, this.GetType(), "", log1, true);
                         return;
                     }
