@@ -143,13 +143,13 @@ namespace EvlaVia.SignRequest
                         string[] data = Checkifpswdvalid(tokenid, subtokenid, val).Split(Convert.ToChar("♠"));
                         if (data[0] == "")
                         {
-                            string login = "loadsignhtml('Sign.html?tokenid=" + tokenid + "&subtokenid=" + subtokenid + "')";
+                            string login = "loadsignhtml('Sign.html?tokenid=" + System.Web.HttpUtility.UrlEncode(tokenid) + "&subtokenid=" + System.Web.HttpUtility.UrlEncode(subtokenid) + "')";
                             ScriptManager.RegisterClientScriptBlock(this, this.GetType(), "", login, true);
                             return;
                         }
                         if (ASPxTextBox1.Text == data[0])
                         {
-                            string login = "loadsignhtml('Sign.html?tokenid=" + tokenid + "&subtokenid=" + subtokenid + "')";
+                            string login = "loadsignhtml('Sign.html?tokenid=" + System.Web.HttpUtility.UrlEncode(tokenid) + "&subtokenid=" + System.Web.HttpUtility.UrlEncode(subtokenid) + "')";
                             ScriptManager.RegisterClientScriptBlock(this, this.GetType(), "", login, true);
                             return;
                         }
