@@ -228,7 +228,7 @@ namespace EvlaVia.SignRequest
             return clsSignRequest.Checkifpswdreqd(val, subtokenid);
         }
         
-        [WebMethod(EnableSession = false)]
+        // the LOGIN postback's own check (its answer holds the request's password): no page method, as no client may read it
         public static string Checkifpswdvalid(string val, string subtokenid, string device)
         {
             return clsSignRequest.Checkifpswdvalid(val, subtokenid, device);
