@@ -142,6 +142,18 @@ namespace EvlaVia.Tests
                 signer.GetStringAsync(site.Url + "SignRequest/WebForm1.aspx?tokenid=SIGNTOKEN0000000000000000000004").Result);
         }
         [Fact]
+        public void TheSignRequestAddressBookListsTheSignedInUsersEntriesWhateverUserTheLinkNames()
+        {
+            Sql("DELETE FROM EMAILCOLLECTION WHERE ID IN (95201, 95202)");
+            Sql("INSERT INTO EMAILCOLLECTION (ID, USERID, EMAILID, ENAME, VISIBILITY) VALUES (95201, 'UR0001', 'g2admin@corp.test', 'G2 Admin Private', 1)");
+            Sql("INSERT INTO EMAILCOLLECTION (ID, USERID, EMAILID, ENAME, VISIBILITY) VALUES (95202, 'UR0002', 'g2clerk@corp.test', 'G2 Clerk Private', 1)");
+            // CLERK's address book, opened with ADMIN's id
+            string book = Session("CLERK").GetStringAsync(site.Url + "SignRequest/SignReq_AdrsBook.aspx?USERID=UR0001").Result;
+            Assert.Contains("G2 Clerk Private", book);
+            Assert.DoesNotContain("G2 Admin Private", book);
+        }
+
+        [Fact]
         public void AStrangerTypesAPublicLinksPasswordAndDownloadsTheFile()
         {
             Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000905', 'deed.txt', 'Deed', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x64656564, 'N')");
