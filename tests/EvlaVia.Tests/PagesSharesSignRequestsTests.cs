@@ -154,6 +154,18 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void AVisitorWhoIsNotLoggedInDeletesNothingFromTheSignRequestAddressBook()
+        {
+            Sql("DELETE FROM EMAILCOLLECTION WHERE ID = 95203");
+            Sql("INSERT INTO EMAILCOLLECTION (ID, USERID, EMAILID, ENAME, VISIBILITY) VALUES (95203, 'UR0002', 'g2kept@corp.test', 'G2 Clerk Kept', 1)");
+            LoginToExplorer();   // the site's libraries have their connection, as after any user's login
+            var visitor = Client(new CookieContainer());
+            const string page = "SignRequest/SignReq_AdrsBook.aspx?USERID=UR0002";
+            Post(visitor, page, visitor.GetStringAsync(site.Url + page).Result, new Dictionary<string, string> { { "__EVENTARGUMENT", "DEL_EMAIL95203" } });
+            Assert.Equal(1, System.Convert.ToInt32(Sql("SELECT COUNT(*) FROM EMAILCOLLECTION WHERE ID = 95203")));
+        }
+
+        [Fact]
         public void AStrangerTypesAPublicLinksPasswordAndDownloadsTheFile()
         {
             Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000905', 'deed.txt', 'Deed', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x64656564, 'N')");
