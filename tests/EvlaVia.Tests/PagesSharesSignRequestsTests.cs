@@ -166,6 +166,18 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void DeleteTemplateListsTheTemplatesOfTheSignedInUserNotOfTheUserTheLinkNames()
+        {
+            Sql("DELETE FROM SIGNREQUEST_TEMPLATE WHERE TEMPLATEID IN ('G2TPL00001', 'G2TPL00002')");
+            Sql("INSERT INTO SIGNREQUEST_TEMPLATE (TEMPLATEID, TEMPLATENAME, USERID, SECURITY) VALUES ('G2TPL00001', 'G2 Admin Only', 'UR0001', '1')");
+            Sql("INSERT INTO SIGNREQUEST_TEMPLATE (TEMPLATEID, TEMPLATENAME, USERID, SECURITY) VALUES ('G2TPL00002', 'G2 Clerk Only', 'UR0002', '1')");
+            // CLERK's list, opened with the administrator ADMIN's id
+            string list = Session("CLERK").GetStringAsync(site.Url + "SignRequest/frmDelTemplate.aspx?userid=UR0001").Result;
+            Assert.Contains("G2 Clerk Only", list);
+            Assert.DoesNotContain("G2 Admin Only", list);
+        }
+
+        [Fact]
         public void AStrangerTypesAPublicLinksPasswordAndDownloadsTheFile()
         {
             Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000905', 'deed.txt', 'Deed', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x64656564, 'N')");
