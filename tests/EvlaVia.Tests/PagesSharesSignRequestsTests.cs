@@ -178,6 +178,13 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void ASigningLinkWhoseTokenHasAnApostropheGoesOnToTheSuccessPageWithIt()
+        {
+            string opened = Client(new CookieContainer()).GetStringAsync(site.Url + "SignRequest/WebForm1.aspx?tokenid=G2O%27Brien").Result;
+            Assert.Contains("window.open('Success.aspx?nextrecp=-1&tokenid=G2O%27Brien', '_self')", opened);
+        }
+
+        [Fact]
         public void AStrangerTypesAPublicLinksPasswordAndDownloadsTheFile()
         {
             Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000905', 'deed.txt', 'Deed', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x64656564, 'N')");
