@@ -185,6 +185,15 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void OpeningASigningLinkWhoseTokensHaveAnApostropheLoadsTheSigningPadWithThem()
+        {
+            var signer = Client(new CookieContainer());
+            const string page = "SignRequest/WebForm1.aspx?tokenid=G2O%27Neil&subtokenid=G2S%27Neil";
+            string opened = Post(signer, page, signer.GetStringAsync(site.Url + page).Result, new Dictionary<string, string> { { "__EVENTARGUMENT", "LOGIN♠Mozilla" } });
+            Assert.Contains("loadsignhtml('Sign.html?tokenid=G2O%27Neil&subtokenid=G2S%27Neil')", opened);
+        }
+
+        [Fact]
         public void AStrangerTypesAPublicLinksPasswordAndDownloadsTheFile()
         {
             Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000905', 'deed.txt', 'Deed', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x64656564, 'N')");
