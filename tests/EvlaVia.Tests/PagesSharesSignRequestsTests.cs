@@ -194,6 +194,16 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void TheSigningPageGivesNoVisitorTheRequestsPassword()
+        {
+            AddRequest("G2TOKEN0000000000000000000000025", "G2SUB00000000000000000000000025", true, null, 1);
+            string answer = Client(new CookieContainer()).PostAsync(site.Url + "SignRequest/WebForm1.aspx/Checkifpswdvalid", new StringContent(
+                "{\"val\":\"G2TOKEN0000000000000000000000025\",\"subtokenid\":\"G2SUB00000000000000000000000025\",\"device\":\"Mozilla\"}",
+                System.Text.Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Result;
+            Assert.DoesNotContain("stored-cipher", answer);
+        }
+
+        [Fact]
         public void AStrangerTypesAPublicLinksPasswordAndDownloadsTheFile()
         {
             Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000905', 'deed.txt', 'Deed', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x64656564, 'N')");
