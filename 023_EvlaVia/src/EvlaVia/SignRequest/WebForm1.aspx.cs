@@ -197,7 +197,7 @@ namespace EvlaVia.SignRequest
             try
             {
                 ASPxTextBox ed = sender as ASPxTextBox;
-                ed.ClientSideEvents.Init = "function(s, e) {s.SetText('" + ed.Text + "');}";
+                ed.ClientSideEvents.Init = "function(s, e) {s.SetText('" + System.Web.HttpUtility.JavaScriptStringEncode(ed.Text) + "');}";
             }
             catch (Exception ex)
             {
