@@ -204,6 +204,17 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void AWrongSigningPasswordWithAnApostropheStaysInThePasswordBox()
+        {
+            AddRequest("G2TOKEN0000000000000000000000026", "G2SUB00000000000000000000000026", true, null, 1);
+            var signer = Client(new CookieContainer());
+            const string page = "SignRequest/WebForm1.aspx?tokenid=G2TOKEN0000000000000000000000026&subtokenid=G2SUB00000000000000000000000026";
+            string refused = Post(signer, page, signer.GetStringAsync(site.Url + page).Result, new Dictionary<string, string> { { "__EVENTARGUMENT", "LOGIN♠Mozilla" }, { "ASPxTextBox1", "G2O'Brien" } });
+            Assert.Contains("alert('Invalid password!')", refused);
+            Assert.Contains(@"s.SetText(\u0027G2O\\u0027Brien\u0027)", refused);   // the box's init, in the controls' JSON
+        }
+
+        [Fact]
         public void AStrangerTypesAPublicLinksPasswordAndDownloadsTheFile()
         {
             Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000905', 'deed.txt', 'Deed', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x64656564, 'N')");
