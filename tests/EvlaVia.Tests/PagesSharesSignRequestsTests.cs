@@ -221,8 +221,9 @@ namespace EvlaVia.Tests
             LoginToExplorer();
             string token = Share("FL00000905", new Dictionary<string, string> { { "chkPassword", "chkPassword" }, { "txtPwd", "Secret#2" }, { "txtConfPwd", "Secret#2" } });
             var stranger = Client(new CookieContainer());
-            // the share page's password prompt asks no login: it holds the link's password to compare the typed one with
-            Assert.Equal("Secret#2", Field(stranger.GetStringAsync(site.Url + "Password.aspx?TokenID=" + token).Result, "hndPwd"));
+            // the share page's password prompt asks no login: it takes the link's password, and the page then lists the file
+            string prompt = "Password.aspx?TokenID=" + token;
+            Assert.Contains("parent.passwordAccepted();", Post(stranger, prompt, stranger.GetStringAsync(site.Url + prompt).Result, new Dictionary<string, string> { { "txtPwd", "Secret#2" }, { "Button1", "OK" } }));
             string page = "SharedLink.aspx?TokenID=" + token;
             string shared = Post(stranger, page, stranger.GetStringAsync(site.Url + page).Result, new Dictionary<string, string> { { "__EVENTARGUMENT", "ShowGrid" } });
             Assert.Matches("<td[^>]*>deed.txt</td>", WebUtility.HtmlDecode(shared));

@@ -37,7 +37,7 @@ namespace EvlaVia
                     objDB = new clsSQLDBOperation(Common.GetConnStr());
                     objDB.OpenConnection();
 
-                    hndPwd.Value = Convert.ToString(objDB.cmdExecuteScalar(@"SELECT PWD FROM SHARELINK WHERE TOKENID='" + (id ?? "").Replace("'", "''") + "'", false));
+                    Session["PWD" + id] = Convert.ToString(objDB.cmdExecuteScalar(@"SELECT PWD FROM SHARELINK WHERE TOKENID='" + (id ?? "").Replace("'", "''") + "'", false));
 
                     objDB.closeConnection();
 
@@ -67,6 +67,27 @@ namespace EvlaVia
 
         protected void btnCancel_Click(object sender, EventArgs e)
         {
+        }
+
+        /// <summary>OK: the typed password is compared on the server with the link's, which the first load keeps in the
+        /// session; a right one is kept as sharedlogin keeps a share link's ("@@" + token), which lets ShareLink list the link.</summary>
+        protected void Button1_Click(object sender, EventArgs e)
+        {
+            try
+            {
+                id = Request.QueryString["TokenID"];
+
+                bool right = txtPwd.Text == (Session["PWD" + id] as string);
+                if (right)
+                {
+                    Session["@@" + id] = "Y";
+                }
+                ClientScript.RegisterStartupScript(this.GetType(), "Password", right ? "parent.passwordAccepted();" : "document.getElementById('lblWrong').style.display = 'inline';", true);
+            }
+            catch (Exception ex)
+            {
+                Common.Error_Display(ex);
+            }
         }
 
         protected void Button1_Init(object sender, EventArgs e)
