@@ -257,6 +257,19 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void APublicLinksPasswordPromptChecksThePasswordWithoutShowingIt()
+        {
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FLG1000005', 'g1lease.txt', 'G1 lease', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x6C65617365, 'N')");
+            LoginToExplorer();
+            string token = Share("FLG1000005", new Dictionary<string, string> { { "chkPassword", "chkPassword" }, { "txtPwd", "G1Secret#5" }, { "txtConfPwd", "G1Secret#5" } });
+            var stranger = Client(new CookieContainer());
+            string page = "Password.aspx?TokenID=" + token, prompt = stranger.GetStringAsync(site.Url + page).Result;
+            Assert.DoesNotContain("G1Secret#5", prompt);
+            Assert.DoesNotContain("parent.passwordAccepted();", Post(stranger, page, prompt, new Dictionary<string, string> { { "txtPwd", "G1Secret#6" }, { "Button1", "OK" } }));
+            Assert.Contains("parent.passwordAccepted();", Post(stranger, page, prompt, new Dictionary<string, string> { { "txtPwd", "G1Secret#5" }, { "Button1", "OK" } }));
+        }
+
+        [Fact]
         public void AUserAsksForFilesAndAStrangerUploadsOneIntoTheLinksFolder()
         {
             Sql("UPDATE USERMASTER SET FULLNAME = 'Ada Admin' WHERE USERID = 'UR0001'");
