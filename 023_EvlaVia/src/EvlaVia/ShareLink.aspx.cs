@@ -144,6 +144,10 @@ namespace EvlaVia
                         objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                         objDB.OpenConnection();
                         FFid = (string)objDB.cmdExecuteScalar("SELECT FFID FROM SHARELINK WHERE TOKENID = '" + EscapeSql(this.ViewState["tokenId"].ToString()) + "'", false);
+                        if (!InShare(FFid))
+                        {
+                            return;
+                        }
                         hndFFID.Value = FFid;
 
                         bindGridData(7);
@@ -204,6 +208,26 @@ namespace EvlaVia
         {
             string token = Convert.ToString(this.ViewState["tokenId"]);
             return (Session["@@" + token] as string) == "Y" ? Session[token] as JalraVex.MelranexSharedLink.ShareLink : null;
+        }
+
+        /// <summary>Whether the page may list or preview item ID: one of the documents of the share link sharedlogin
+        /// accepted, or a public link's file or folder or what lies in that folder, while the link is open as the first
+        /// load opens it (not past its expiry date; its password given on Password.aspx when it has one).</summary>
+        private bool InShare(string id)
+        {
+            string token = Convert.ToString(this.ViewState["tokenId"]);
+            JalraVex.MelranexSharedLink.ShareLink sh = AcceptedShareLink();
+            if (sh != null)
+            {
+                return sh.GetSharedDocuments().Select("FILEID = '" + EscapeSql(id) + "'").Length > 0;
+            }
+            DataTable link = Common.Query("SELECT FFID, SETPWD, EXPIREDT FROM SHARELINK WHERE TOKENID = @p0", token);
+            if (link.Rows.Count == 0 || (link.Rows[0]["EXPIREDT"] != DBNull.Value && DateTime.Compare(((DateTime)link.Rows[0]["EXPIREDT"]).Date, DateTime.Now.Date) < 0)
+                || ((bool)link.Rows[0]["SETPWD"] && (Session["@@" + token] as string) != "Y"))
+            {
+                return false;
+            }
+            return Convert.ToInt32(Common.Query("SELECT COUNT(*) FROM DBO.GETSUBFOLDERSID(@p0) WHERE FID = @p1 OR FID = (SELECT FOLDERID FROM CONTAINER WHERE FILEID = @p1)", link.Rows[0]["FFID"], id).Rows[0][0]) > 0;
         }
 
         /// <summary>A share link's token: its documents once sharedlogin accepted the visitor, else its entry page
