@@ -270,6 +270,20 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void APublicLinkListsNothingOnShowGridBeforeItsPasswordOrPastItsExpiry()
+        {
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FLG1000006', 'g1terms.txt', 'G1 terms', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x7465726D73, 'N')");
+            LoginToExplorer();
+            string token = Share("FLG1000006", new Dictionary<string, string> { { "chkPassword", "chkPassword" }, { "txtPwd", "G1Secret#6" }, { "txtConfPwd", "G1Secret#6" } });
+            var stranger = Client(new CookieContainer());
+            string page = "SharedLink.aspx?TokenID=" + token;
+            Assert.DoesNotContain("g1terms.txt", Post(stranger, page, stranger.GetStringAsync(site.Url + page).Result, new Dictionary<string, string> { { "__EVENTARGUMENT", "ShowGrid" } }));
+            Sql("INSERT INTO SHARELINK (TOKENID, FFID, USERID, SETPWD, EXPIREDT) VALUES ('G1expiredtoken06', 'FLG1000006', 'UR0001', 0, DATEADD(DAY, -2, GETDATE()))");
+            page = "SharedLink.aspx?TokenID=G1expiredtoken06";
+            Assert.DoesNotContain("g1terms.txt", Post(stranger, page, stranger.GetStringAsync(site.Url + page).Result, new Dictionary<string, string> { { "__EVENTARGUMENT", "ShowGrid" } }));
+        }
+
+        [Fact]
         public void AUserAsksForFilesAndAStrangerUploadsOneIntoTheLinksFolder()
         {
             Sql("UPDATE USERMASTER SET FULLNAME = 'Ada Admin' WHERE USERID = 'UR0001'");
