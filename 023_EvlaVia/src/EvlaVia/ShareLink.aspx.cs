@@ -163,6 +163,10 @@ namespace EvlaVia
                     {
                         string[] Splitid = (Request[postEventArgumentID]).Replace("ExpandGrid##", "").Split(new string[] { "##" }, StringSplitOptions.None);
                         FFid = Splitid[0];
+                        if (!InShare(FFid))
+                        {
+                            return;
+                        }
                         objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                         objDB.OpenConnection();
 
@@ -175,6 +179,10 @@ namespace EvlaVia
                     {
                         string[] Splitid = (Request[postEventArgumentID]).Replace("Up##", "").Split(new string[] { "##" }, StringSplitOptions.None);
                         FFid = Splitid[0];
+                        if (!InShare(FFid) || (Splitid[1] != "7" && Splitid[1] != "8"))
+                        {
+                            return;
+                        }
                         objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                         objDB.OpenConnection();
                         bindGridData(Convert.ToInt16(Splitid[1].ToString()));
