@@ -284,6 +284,20 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void APublicLinkToAFolderOpensThatFolderAndNoOther()
+        {
+            Sql("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERDESC, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('FDG1000016', 'G1Minutes', 'G1 minutes', '0', GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N')");
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FLG1000016', 'g1minutes.txt', 'G1 minutes', 'FDG1000016', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x6D696E73, 'N')");
+            LoginToExplorer();
+            string token = Share("FDG1000016", new Dictionary<string, string>());
+            var stranger = Client(new CookieContainer());
+            string page = "SharedLink.aspx?TokenID=" + token, shared = stranger.GetStringAsync(site.Url + page).Result;
+            Assert.Matches("<td[^>]*>g1minutes.txt</td>", WebUtility.HtmlDecode(Post(stranger, page, shared, new Dictionary<string, string> { { "__EVENTARGUMENT", "ExpandGrid##FDG1000016" } })));
+            Assert.DoesNotContain("offer.txt", Post(stranger, page, shared, new Dictionary<string, string> { { "__EVENTARGUMENT", "ExpandGrid##FD00000001" } }));
+            Assert.DoesNotContain("offer.txt", Post(stranger, page, shared, new Dictionary<string, string> { { "__EVENTARGUMENT", "Up##FD00000001##8" } }));
+        }
+
+        [Fact]
         public void AUserAsksForFilesAndAStrangerUploadsOneIntoTheLinksFolder()
         {
             Sql("UPDATE USERMASTER SET FULLNAME = 'Ada Admin' WHERE USERID = 'UR0001'");
