@@ -761,7 +761,7 @@ namespace EvlaVia
                 }
                 objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                 objDB.OpenConnection();
-                if (Common.IsFileFolderExist(strSpliter[0]))
+                if (Common.IsFileFolderExist(strSpliter[0]) && InShare(strSpliter[0]))
                 {
                     if (strSpliter[1].ToUpper(Common.getculture()).EndsWith(".LNK"))
                     {
