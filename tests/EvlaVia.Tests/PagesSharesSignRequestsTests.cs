@@ -298,6 +298,19 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void APublicLinksPreviewShowsItsOwnFileAndNoOther()
+        {
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FLG1000024', 'g1brief.txt', 'G1 brief', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x6272696566, 'N')");
+            LoginToExplorer();
+            string token = Share("FLG1000024", new Dictionary<string, string>());
+            var stranger = Client(new CookieContainer());
+            string page = "SharedLink.aspx?TokenID=" + token, shared = stranger.GetStringAsync(site.Url + page).Result;
+            string preview(string arg) => Post(stranger, page, shared, new Dictionary<string, string> { { "__EVENTTARGET", "cbViewer" }, { "__EVENTARGUMENT", arg }, { "xlsSize", "{\"xlsHeight\":600,\"xlsWidth\":800}" } });
+            Assert.Contains(">brief</textarea>", preview("FLG1000024||g1brief.txt||L"));
+            Assert.DoesNotContain(">hello</textarea>", preview("FL00000001||offer.txt||L"));
+        }
+
+        [Fact]
         public void AUserAsksForFilesAndAStrangerUploadsOneIntoTheLinksFolder()
         {
             Sql("UPDATE USERMASTER SET FULLNAME = 'Ada Admin' WHERE USERID = 'UR0001'");
