@@ -1808,7 +1808,10 @@ namespace EvlaVia
             try
             {
 
-                HttpContext.Current.Session["@@" + tokenid] = "Y";
+                if ((HttpContext.Current.Session["@@" + tokenid] as string) != "Y")
+                {
+                    return "F";
+                }
                 return "Y";
             }
 
