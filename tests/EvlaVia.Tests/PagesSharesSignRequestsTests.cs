@@ -311,6 +311,18 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void TheRequestLinkPageOpensNoPublicLinkWithoutItsPassword()
+        {
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FLG1000007', 'g1offer.txt', 'G1 offer', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x6F66666572, 'N')");
+            LoginToExplorer();
+            string token = Share("FLG1000007", new Dictionary<string, string> { { "chkPassword", "chkPassword" }, { "txtPwd", "G1Secret#7" }, { "txtConfPwd", "G1Secret#7" } });
+            var stranger = Client(new CookieContainer());
+            stranger.PostAsync(site.Url + "requestlink.aspx/GenerateTokenWithPrefix", new StringContent("{\"tokenid\":\"" + token + "\"}", System.Text.Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Wait();
+            string page = "SharedLink.aspx?TokenID=" + token;
+            Assert.DoesNotContain("g1offer.txt", Post(stranger, page, stranger.GetStringAsync(site.Url + page).Result, new Dictionary<string, string> { { "__EVENTARGUMENT", "ShowGrid" } }));
+        }
+
+        [Fact]
         public void AUserAsksForFilesAndAStrangerUploadsOneIntoTheLinksFolder()
         {
             Sql("UPDATE USERMASTER SET FULLNAME = 'Ada Admin' WHERE USERID = 'UR0001'");
