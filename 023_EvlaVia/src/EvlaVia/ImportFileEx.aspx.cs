@@ -597,7 +597,7 @@ namespace EvlaVia
 
                                 if (Convert.ToString(objSQLDBOperation.cmdExecuteScalar("SELECT DBO.ISDUPLICATEBYNAME('" + dr["FILENAME"].ToString().Replace("'", "''") + "','" + (FolderID ?? "").Replace("'", "''") + "',0 )")) != "-1")
                                 {
-                                    string msg = string.Format("alert(\"" + global::Resources.messages.A372 + "\");", dr["FILENAME"].ToString());
+                                    string msg = string.Format("alert(\"" + global::Resources.messages.A372 + "\");", HttpUtility.JavaScriptStringEncode(dr["FILENAME"].ToString()));
 
                                     ScriptManager.RegisterClientScriptBlock(this.Page, this.Page.GetType(), "Alert", msg, true);
                                     objSQLDBOperation.closeConnection();
