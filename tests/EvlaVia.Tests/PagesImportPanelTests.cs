@@ -3,8 +3,9 @@ using Xunit;
 namespace EvlaVia.Tests
 {
     /// <summary>Import > Files files a file added after the profile was picked with that profile, the index values and
-    /// the description the panel showed; a search result shows its version; Import opens nothing on the Repository node,
-    /// where it is switched off.</summary>
+    /// the description the panel showed; a document saved from the editor under a name the folder holds is refused with
+    /// that name in the message; a search result shows its version; Import opens nothing on the Repository node, where it
+    /// is switched off.</summary>
     [Collection("site")]
     public class PagesImportPanelTests : SitePage
     {
@@ -54,6 +55,19 @@ namespace EvlaVia.Tests
             string grid = Post("Main.aspx", LoginToExplorer(), "__EVENTARGUMENT", "LoadSearchbtnSearchMain_new1", "btnSearchMain_new1", "ledger69");
             Assert.Matches("<td data-field=\"NAME\"[^>]*>ledger69.txt</td>", grid);
             Assert.Contains("<td data-field=\"VERSION\" title=\"3\">3</td>", grid);
+        }
+
+        [Fact]
+        public void ADocumentSavedUnderANameTheFolderHoldsIsNamedInTheMessage()
+        {
+            // a document saved from the editor (OPENFROM=EDITDOC) under the name of one the folder holds, with quotes in it
+            Sql("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('FD00000947', 'G4 Plans', '0', GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N')");
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000947', 'G4 \"Q3\" plan.txt', '', 'FD00000947', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x74657874, 'N')");
+            LoginToExplorer();
+            const string url = "ImportFileEx.aspx?FDID=FD00000947&OPENFROM=EDITDOC";
+            string form = Post(url, Get(url), "__EVENTARGUMENT", "AttachFiles##" + Upload("FileUpload.ashx", "draft947.txt", "Draft"));
+            string refused = Post(url, form, "__EVENTARGUMENT", "ValidateProfileProperties", "TxtFileName", "G4 \"Q3\" plan.txt");
+            Assert.Contains("alert(\"A file named 'G4 \\\"Q3\\\" plan.txt' already exists in this folder.\");", refused);
         }
 
         [Fact]
