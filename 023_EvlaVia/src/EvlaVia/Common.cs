@@ -326,6 +326,13 @@ namespace EvlaVia
         }
         public static string GetAbsolutePath(string filefolderid, string stateDelete = "N") { return GetPath(filefolderid, stateDelete); }
 
+        /// <summary>Whether the path names a file inside the folder (such as the site's Upload, where the pages keep uploads).</summary>
+        public static bool IsInFolder(string folder, string filePath)
+        {
+            try { return Path.GetFullPath(filePath).StartsWith(Path.GetFullPath(folder).TrimEnd(Path.DirectorySeparatorChar) + Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase); }
+            catch (Exception) { return false; }
+        }
+
         public static bool IsFileFolderExist(string strFileID) { return Convert.ToString(Scalar("SELECT DBO.ISFILEFOLDEREXIST(@p0)", strFileID)) == "T"; }
 
         public static bool IsFileFolderDeleted(string strFileID)

@@ -60,6 +60,10 @@ namespace EvlaVia
 
                 if (!string.IsNullOrEmpty(Request["FPATH"]))
                 {
+                    if (!Common.IsInFolder(Server.MapPath("~/Upload"), Request["FPATH"].ToString()))
+                    {
+                        throw new FileNotFoundException(Resources.Resource.FileNotExist);
+                    }
                     bytearraydata = File.ReadAllBytes(Request["FPATH"].ToString());
                 }
                 else
