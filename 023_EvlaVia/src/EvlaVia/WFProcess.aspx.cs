@@ -1509,6 +1509,10 @@ namespace EvlaVia
 
             try
             {
+                if (!Common.IsInFolder(Server.MapPath("~/Upload"), FilePath))
+                {
+                    throw new FileNotFoundException(Resources.Resource.FileNotExist);
+                }
                 string _strNewFileID = null;
 
 
