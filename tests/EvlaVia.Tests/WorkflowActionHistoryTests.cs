@@ -6,8 +6,8 @@ using Xunit;
 
 namespace EvlaVia.Tests
 {
-    /// <summary>A document attached when taking a workflow step is stored with the action; the workflow
-    /// history names who started the workflow and how.</summary>
+    /// <summary>A document attached when taking a workflow step is stored with the action, from the site's Upload folder
+    /// only; the workflow history names who started the workflow and how.</summary>
     [Collection("site")]
     public class WorkflowActionHistoryTests : SitePage
     {
@@ -47,6 +47,35 @@ namespace EvlaVia.Tests
             string file = Sql("SELECT ATTACHDOCSID FROM WFUSERACTIONS WHERE TRANSID = 'TR00000921'").ToString();
             Assert.Equal("review-notes-0921.txt", Sql("SELECT FILENAME FROM CONTAINER WHERE FILEID = '" + file + "'"));
             Assert.Equal("review-notes-0921.txt", Sql("SELECT ATTACHDOCSNAME_LOG FROM WFUSERACTIONS WHERE TRANSID = 'TR00000921'"));   // the histories' name
+        }
+
+        [Fact]
+        public void AnAttachmentIsTakenFromTheUploadFolderOnly()
+        {
+            string instance = Start("944");
+            string page = "WFProcess.aspx?WFID=" + instance + "&TREETAG=WFLOWMW&TRANSID=TR00000944";
+            string form = Get(page);
+            var upload = new MultipartFormDataContent();
+            foreach (Match m in Regex.Matches(form, "<input[^>]*type=\"hidden\"[^>]*>"))
+                upload.Add(new StringContent(WebUtility.HtmlDecode(Regex.Match(m.Value, "value=\"([^\"]*)\"").Groups[1].Value)), WebUtility.HtmlDecode(Regex.Match(m.Value, "name=\"([^\"]*)\"").Groups[1].Value));
+            upload.Add(new ByteArrayContent(System.Text.Encoding.UTF8.GetBytes("G4 review notes")), "ASPxUploadControl1", "g4-review-0944.txt");
+            string uploaded = http.PostAsync(site.Url + page, upload).Result.Content.ReadAsStringAsync().Result;
+            string data = Regex.Unescape(Regex.Match(WebUtility.HtmlDecode(uploaded), "\"callbackData\":\"([^\"]+)\"").Groups[1].Value);
+            // the page's own upload goes with a file named by its path elsewhere on the server
+            string elsewhere = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "g4-minutes-" + System.Guid.NewGuid().ToString("N") + ".txt");
+            System.IO.File.WriteAllText(elsewhere, "G4 board minutes");
+            try
+            {
+                string attached = Post(page, uploaded, "__EVENTARGUMENT", "AttachFiles##" + data + "g4-minutes.txt|" + elsewhere + "|" + System.Guid.NewGuid());
+                Post(page, attached, "__EVENTARGUMENT", "COMMIT##TR00000944##", "txtComment", "Notes attached");
+            }
+            finally
+            {
+                System.IO.File.Delete(elsewhere);
+            }
+            Assert.Equal(0, System.Convert.ToInt32(Sql("SELECT COUNT(*) FROM CONTAINER WHERE FILENAME LIKE 'g4-minutes-%'")));
+            string file = Sql("SELECT ATTACHDOCSID FROM WFUSERACTIONS WHERE TRANSID = 'TR00000944'").ToString().Trim(',');
+            Assert.Equal("g4-review-0944.txt", Sql("SELECT FILENAME FROM CONTAINER WHERE FILEID = '" + file + "'"));
         }
 
         [Fact]
