@@ -1827,9 +1827,10 @@ namespace EvlaVia
         {
             try
             {
-                var filePath = Server.MapPath(string.Format("{0}/{1}/{2}", HttpContext.Current.Request.ApplicationPath, "Upload", e.UploadedFile.FileName));
+                var filePath = Server.MapPath(string.Format("{0}/{1}/{2}/{3}", HttpContext.Current.Request.ApplicationPath, "Upload", Guid.NewGuid().ToString("N"), e.UploadedFile.FileName));
+                Directory.CreateDirectory(Path.GetDirectoryName(filePath));
                 e.UploadedFile.SaveAs(filePath);                
-                UploadingUtils.RemoveFileWithDelay(e.UploadedFile.FileName, filePath, 60);
+                UploadingUtils.RemoveFileWithDelay(filePath, filePath, 60);
                 e.CallbackData = e.UploadedFile.FileName + "|" + filePath + "|" + Guid.NewGuid().ToString() + "♠";
             }
             catch (Exception ex)
