@@ -7,7 +7,7 @@ using Xunit;
 namespace EvlaVia.Tests
 {
     /// <summary>A document attached when taking a workflow step is stored with the action, from the site's Upload folder
-    /// only; the workflow history names who started the workflow and how.</summary>
+    /// only, two of one name each with its own content; the workflow history names who started the workflow and how.</summary>
     [Collection("site")]
     public class WorkflowActionHistoryTests : SitePage
     {
@@ -41,7 +41,7 @@ namespace EvlaVia.Tests
             string uploaded = http.PostAsync(site.Url + page, upload).Result.Content.ReadAsStringAsync().Result;
             // ... and the upload's answer is handed to the step's attachments, as the control's FileUploadComplete does
             string data = Regex.Unescape(Regex.Match(WebUtility.HtmlDecode(uploaded), "\"callbackData\":\"([^\"]+)\"").Groups[1].Value);
-            Assert.EndsWith("-site/Upload/review-notes-0921.txt", data.Split('|')[1]);   // kept in the site's Upload folder (SiteFixture's site)
+            Assert.Matches("-site/Upload/[0-9a-f]{32}/review-notes-0921.txt$", data.Split('|')[1]);   // kept in a folder of its own in the site's Upload folder (SiteFixture's site)
             string attached = Post(page, uploaded, "__EVENTARGUMENT", "AttachFiles##" + data);
             Post(page, attached, "__EVENTARGUMENT", "COMMIT##TR00000921##", "txtComment", "Notes attached");
             string file = Sql("SELECT ATTACHDOCSID FROM WFUSERACTIONS WHERE TRANSID = 'TR00000921'").ToString();
@@ -76,6 +76,30 @@ namespace EvlaVia.Tests
             Assert.Equal(0, System.Convert.ToInt32(Sql("SELECT COUNT(*) FROM CONTAINER WHERE FILENAME LIKE 'g4-minutes-%'")));
             string file = Sql("SELECT ATTACHDOCSID FROM WFUSERACTIONS WHERE TRANSID = 'TR00000944'").ToString().Trim(',');
             Assert.Equal("g4-review-0944.txt", Sql("SELECT FILENAME FROM CONTAINER WHERE FILEID = '" + file + "'"));
+        }
+
+        [Fact]
+        public void TwoAttachmentsOfOneNameAreBothStored()
+        {
+            string instance = Start("954");
+            string page = "WFProcess.aspx?WFID=" + instance + "&TREETAG=WFLOWMW&TRANSID=TR00000954";
+            string form = Get(page);
+            // two files of one name chosen one after the other, each handed to the step's attachments
+            foreach (string text in new[] { "G4 agenda of May", "G4 agenda of June" })
+            {
+                var upload = new MultipartFormDataContent();
+                foreach (Match m in Regex.Matches(form, "<input[^>]*type=\"hidden\"[^>]*>"))
+                    upload.Add(new StringContent(WebUtility.HtmlDecode(Regex.Match(m.Value, "value=\"([^\"]*)\"").Groups[1].Value)), WebUtility.HtmlDecode(Regex.Match(m.Value, "name=\"([^\"]*)\"").Groups[1].Value));
+                upload.Add(new ByteArrayContent(System.Text.Encoding.UTF8.GetBytes(text)), "ASPxUploadControl1", "g4-agenda-0954.txt");
+                string uploaded = http.PostAsync(site.Url + page, upload).Result.Content.ReadAsStringAsync().Result;
+                string data = Regex.Unescape(Regex.Match(WebUtility.HtmlDecode(uploaded), "\"callbackData\":\"([^\"]*)\"").Groups[1].Value);
+                form = Post(page, uploaded, "__EVENTARGUMENT", "AttachFiles##" + data);
+            }
+            Post(page, form, "__EVENTARGUMENT", "COMMIT##TR00000954##", "txtComment", "Agendas attached");
+            var stored = new List<string>();
+            foreach (string file in Sql("SELECT ATTACHDOCSID FROM WFUSERACTIONS WHERE TRANSID = 'TR00000954'").ToString().Split(','))
+                stored.Add(System.Text.Encoding.UTF8.GetString((byte[])Sql("SELECT DOCUMENT FROM CONTAINER WHERE FILEID = '" + file + "' AND FILENAME = 'g4-agenda-0954.txt'")));
+            Assert.Equal(new[] { "G4 agenda of May", "G4 agenda of June" }, stored);
         }
 
         [Fact]
