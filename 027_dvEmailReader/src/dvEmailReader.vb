@@ -696,6 +696,10 @@ Public Class dvEmailReader
 
     Private Sub btnSaveCopyToMelranex_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnSaveCopyToMelranex.ItemClick
         Try
+            If Not BlnReadRgiht Then
+                XtraMessageBox.Show(My.Resources.A49, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                Exit Sub
+            End If
 
             Dim strTemp As String = System.IO.Path.GetTempPath & "Melranex"
             Dim strPath As String = Path.GetFileNameWithoutExtension(FileName) & ".pdf"
