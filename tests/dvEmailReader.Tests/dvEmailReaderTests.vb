@@ -50,4 +50,29 @@ Public Class dvEmailReaderTests
         Assert.Contains("bob@example.org", printed)
         f.Dispose()
     End Sub
+
+    ' A mail the user may not read is not sent on to the system as a PDF by "Save a copy to the system", as the other
+    ' exports refuse it.
+    <Fact>
+    Public Sub AMailWithoutReadRightIsNotSavedToTheSystem()
+        Dim mail As String = "From: Ann <ann@example.org>" & vbCrLf & "To: Bob <bob@example.org>" & vbCrLf & "Subject: Salaries" & vbCrLf &
+            "Date: Mon, 14 Dec 2026 10:00:00 +0000" & vbCrLf & "Content-Type: text/plain" & vbCrLf & vbCrLf & "Not for all." & vbCrLf
+        Dim pdf As String = Path.Combine(Path.GetTempPath() & "Melranex", "G5 salaries.pdf")
+        Directory.CreateDirectory(Path.GetDirectoryName(pdf))
+        File.Delete(pdf)
+        Dim f As New Form
+        Dim c As New Reader With {.Dock = DockStyle.Fill}
+        f.Controls.Add(c)
+        f.Show()
+        c.LoadDocument(New MemoryStream(Text.Encoding.ASCII.GetBytes(mail)), "", "G5 salaries.eml", False)
+        Dim texts As List(Of String)
+        Using b As New Boxes(Sub(d) d.Close())
+            texts = b.Texts
+            CType(GetType(Reader).GetProperty("btnSaveCopyToMelranex", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(c), DevExpress.XtraBars.BarItem).PerformClick()
+            Application.DoEvents()
+        End Using
+        Assert.Contains(Boxes.Res("A49"), texts)
+        Assert.False(File.Exists(pdf))
+        f.Dispose()
+    End Sub
 End Class
