@@ -16,6 +16,10 @@ Partial Public Class valvoTix
 
     Private Sub btnSaveToMelranex_ItemClick(sender As Object, e As ItemClickEventArgs) Handles btnSSSaveToMelranex.ItemClick
         Try
+            If Not mainMod.FileFolderRight(FileID, mainMod.RIGHT.READ, UserID) Then
+                XtraMessageBox.Show(My.Resources.A49, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Exit Sub
+            End If
             Dim fsFileStream As New clsFileStream(FileID)
             Dim sTempFolder As String = Path.GetTempPath & "Melranex"
             Dim sTempLocation As String = Path.Combine(sTempFolder, FileName)
@@ -59,6 +63,10 @@ Partial Public Class valvoTix
 
     Private Sub btnRTFSaveToMelranex_ItemClick(sender As Object, e As ItemClickEventArgs) Handles btnRTFSaveToMelranex.ItemClick
         Try
+            If Not mainMod.FileFolderRight(FileID, mainMod.RIGHT.READ, UserID) Then
+                XtraMessageBox.Show(My.Resources.A49, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Exit Sub
+            End If
             Dim fsFileStream As New clsFileStream(FileID)
             Dim sTempFolder As String = Path.GetTempPath & "Melranex"
             Dim sTempLocation As String = Path.Combine(sTempFolder, FileName)
@@ -104,6 +112,10 @@ Partial Public Class valvoTix
 
     Private Sub btnCADSaveCopyToMelranex_ItemClick(sender As Object, e As ItemClickEventArgs) Handles btnCADSaveCopyToMelranex.ItemClick
         Try
+            If Not mainMod.FileFolderRight(FileID, mainMod.RIGHT.READ, UserID) Then
+                XtraMessageBox.Show(My.Resources.A49, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Exit Sub
+            End If
             Dim fsFileStream As New clsFileStream(FileID)
             Dim sTempFolder As String = Path.GetTempPath & "Melranex"
             Dim sTempLocation As String = Path.Combine(sTempFolder, FileName)
@@ -169,6 +181,10 @@ Partial Public Class valvoTix
 
     Private Sub btnPDFSaveCopyToMelranex_ItemClick(sender As Object, e As ItemClickEventArgs) Handles btnPDFSaveCopyToMelranex.ItemClick
         Try
+            If Not mainMod.FileFolderRight(FileID, mainMod.RIGHT.READ, UserID) Then
+                XtraMessageBox.Show(My.Resources.A49, strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Exit Sub
+            End If
             Dim fsFileStream As New clsFileStream(FileID)
             Dim sTempFolder As String = Path.GetTempPath & "Melranex"
             Dim sTempLocation As String = Path.Combine(sTempFolder, FileName)
