@@ -383,6 +383,37 @@ Public Class DVImportTests
         Assert.Equal({"offer (1).txt", "offer.txt"}, Files("FD00000001"))
         SqlServerFixture.Scalar("DELETE FROM CONTAINER")
     End Sub
+    ' The previewer's "Save a copy to Melranex" (005) refuses a user who may preview the document but not read it, as its
+    ' "Save a copy to local computer" does: no copy is handed to the import dialog.
+    <Fact>
+    Public Sub ThePreviewersSaveCopyToMelranexRefusesAUserWithoutReadRight()
+        Dim a As String = NewFile("G5 payroll.txt", "payroll")
+        SendToInvoices(a)
+        Dim id As String = CStr(SqlServerFixture.Scalar("SELECT FILEID FROM CONTAINER WHERE FILENAME='G5 payroll.txt'"))
+        SqlServerFixture.Scalar("INSERT INTO SECURITYTEMPLATE (SECURITYID,USERID,URIGHTS) VALUES ('SE0000G501','UR0002','YYNNNNNNNNNN')")
+        SqlServerFixture.Scalar("UPDATE CONTAINER SET SECURITYID='SE0000G501' WHERE FILEID=@p0", id)
+        Dim host As New Form
+        Dim viewer As New valvoTix.valvoTix
+        host.Controls.Add(viewer)
+        host.Show()
+        viewer.ConnectionString = SqlServerFixture.ConnectionString
+        viewer.PreviewDocument(id, "G5 payroll.txt", "", "UR0002")
+        Dim opened As Boolean = False, texts As List(Of String)
+        Using bx As New Boxes
+            texts = bx.Texts
+            bx.On(Of frmAddFileFolder)(Sub(f)
+                                           opened = True
+                                           f.Close()
+                                       End Sub)
+            GetType(valvoTix.valvoTix).GetMethod("btnRTFSaveToMelranex_ItemClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(viewer, {Nothing, Nothing})
+        End Using
+        host.Dispose()
+        Start()
+        SqlServerFixture.Scalar("DELETE FROM CONTAINER")
+        SqlServerFixture.Scalar("DELETE FROM SECURITYTEMPLATE WHERE SECURITYID='SE0000G501'")
+        Assert.False(opened)
+        Assert.Contains(New Resources.ResourceManager("valvoTix.Resources", GetType(valvoTix.valvoTix).Assembly).GetString("A49"), texts)
+    End Sub
     ' A workflow picked for the file in the import dialog starts with the new document at its first step, due as that
     ' step says (1 day 04:30).
     <Fact>
