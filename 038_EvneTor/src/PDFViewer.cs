@@ -1196,6 +1196,12 @@ namespace EvneTor
         {
             try
             {
+                if (!FileFolderRight(FileID, RIGHT.READ, UserID))
+                {
+                    XtraMessageBox.Show(EvneTor.My.Resources.Resources.A49, ModMain.strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                    return;
+                }
+
                 // The copy is written to a "Melranex" folder under the user temp path and named
                 // after the document's file name. An existing file with that name is overwritten.
                 string TempFilePath = Path.GetTempPath() + "Melranex";
