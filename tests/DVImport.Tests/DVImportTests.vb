@@ -414,6 +414,41 @@ Public Class DVImportTests
         Assert.False(opened)
         Assert.Contains(New Resources.ResourceManager("valvoTix.Resources", GetType(valvoTix.valvoTix).Assembly).GetString("A49"), texts)
     End Sub
+    ' The PDF viewer's "Save a copy to Melranex" (038) refuses a user who may preview the PDF but not read it, as its
+    ' "Save a copy to local computer" does.
+    <Fact>
+    Public Sub ThePdfViewersSaveCopyToMelranexRefusesAUserWithoutReadRight()
+        Dim a As String = Path.Combine(dir, "G5 ledger.pdf")
+        Using d As New PdfSharp.Pdf.PdfDocument
+            d.AddPage()
+            d.Save(a)
+        End Using
+        SendToInvoices(a)
+        Dim id As String = CStr(SqlServerFixture.Scalar("SELECT FILEID FROM CONTAINER WHERE FILENAME='G5 ledger.pdf'"))
+        SqlServerFixture.Scalar("INSERT INTO SECURITYTEMPLATE (SECURITYID,USERID,URIGHTS) VALUES ('SE0000G502','UR0002','YYNNNNNNNNNN')")
+        SqlServerFixture.Scalar("UPDATE CONTAINER SET SECURITYID='SE0000G502' WHERE FILEID=@p0", id)
+        Dim host As New Form
+        Dim viewer As New EvneTor.PDFViewer
+        host.Controls.Add(viewer)
+        host.Show()
+        viewer.ConnectionString = SqlServerFixture.ConnectionString
+        viewer.LoadDocument(id, "G5 ledger.pdf", "", "UR0002")
+        Dim opened As Boolean = False, texts As List(Of String)
+        Using bx As New Boxes
+            texts = bx.Texts
+            bx.On(Of frmAddFileFolder)(Sub(f)
+                                           opened = True
+                                           f.Close()
+                                       End Sub)
+            GetType(EvneTor.PDFViewer).GetMethod("btnSaveCopytoMelranex_ItemClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(viewer, {Nothing, Nothing})
+        End Using
+        host.Dispose()
+        Start()
+        SqlServerFixture.Scalar("DELETE FROM CONTAINER")
+        SqlServerFixture.Scalar("DELETE FROM SECURITYTEMPLATE WHERE SECURITYID='SE0000G502'")
+        Assert.False(opened)
+        Assert.Contains(New Resources.ResourceManager("EvneTor.My.Resources.Resources", GetType(EvneTor.PDFViewer).Assembly).GetString("A49"), texts)
+    End Sub
     ' A workflow picked for the file in the import dialog starts with the new document at its first step, due as that
     ' step says (1 day 04:30).
     <Fact>
