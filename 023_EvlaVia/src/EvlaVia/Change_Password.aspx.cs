@@ -70,6 +70,12 @@ public class Change_Password : System.Web.UI.Page
             Session["struid"] = struid;
             ReqestFrom = Request.QueryString["REQUESTFROM"];
             //Here we are identifying the user with the help of strUID and by checking the request is coming form outside or internal
+            if (struid != null && struid != Convert.ToString(clsAppSetting.ApplicationSetting.UserID) && !clsAppSetting.ApplicationSetting.IsAdmin)
+            {
+                //only an administrator sets another user's password (Users and groups opens this page with his id)
+                Common.ShowMessage(Resources.Resource.Title_Melranex, Common.GetMessage("A49"));
+                return;
+            }
 
             objDB.OpenConnection();
             if (txtNewPwd.Visible)
