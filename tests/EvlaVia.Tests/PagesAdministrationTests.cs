@@ -86,6 +86,23 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void OnlyAnAdministratorSetsAnotherUsersPassword()
+        {
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR3311', 'G3PWDA', PASSWARD, '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR3312', 'G3PWDB', PASSWARD, '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            string stored = Sql("SELECT PASSWARD FROM USERMASTER WHERE USERID = 'UR3312'").ToString();
+            // an ordinary user opens the page with another user's id, as Users and groups opens it: refused, nothing stored
+            HttpClient clerk = Session("G3PWDA");
+            const string page = "Change_Password.aspx?USERID=UR3312";
+            Assert.Contains("You do not have the rights for this operation.", Post(clerk, page, clerk.GetStringAsync(site.Url + page).Result, new Dictionary<string, string> { { "txtNewPwd", "Secret#12345" }, { "txtConfirmPwd", "Secret#12345" }, { "btnOk", "OK" } }));
+            Assert.Equal(stored, Sql("SELECT PASSWARD FROM USERMASTER WHERE USERID = 'UR3312'"));
+            // the administrator resets it from the users list
+            Login();
+            Post(page, Get(page), new Dictionary<string, string> { { "txtNewPwd", "Secret#12345" }, { "txtConfirmPwd", "Secret#12345" }, { "btnOk", "OK" } });
+            Assert.NotEqual(stored, Sql("SELECT PASSWARD FROM USERMASTER WHERE USERID = 'UR3312'"));
+        }
+
+        [Fact]
         public void LogoutEndsTheSession()
         {
             Login();
