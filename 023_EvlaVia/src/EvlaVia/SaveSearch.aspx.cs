@@ -14,6 +14,7 @@ namespace EvlaVia
     {
         DataSet dsSearchSet = new DataSet();
         string SID;
+        bool blnOthersSearch; // SID names another user's saved search: only its owner or an administrator reads or changes it
         DBOperation.clsSQLDBOperation objDB;
         protected override void InitializeCulture()
         {
@@ -29,10 +30,11 @@ namespace EvlaVia
                 if (!string.IsNullOrEmpty(Request["SID"]))
                 {
                     SID = Request["SID"].Trim().Replace("'", "''");
+                    blnOthersSearch = !clsAppSetting.ApplicationSetting.IsAdmin && Common.Query("SELECT SSNO FROM SAVESEARCH WHERE SSNO = @p0 AND SOWNER = @p1", SID.EndsWith("E") || SID.EndsWith("R") ? SID.Substring(0, SID.Length - 1) : SID, clsAppSetting.ApplicationSetting.UserID).Rows.Count == 0;
                     if (SID.EndsWith("E") || SID.EndsWith("R") && SID != "RR")
                     {
                         SID = SID.Substring(0, SID.Length-1);
-                        if (!IsPostBack)
+                        if (!IsPostBack && !blnOthersSearch)
                         {
                             this.FillSaveSearch();
                         }
@@ -336,6 +338,10 @@ namespace EvlaVia
                         objDB.storeProcedureNonQuery("ADDSAVESEARCH", Param, ParamVal);
                         ScriptManager.RegisterClientScriptBlock(btnOk, this.GetType(), "", "window.parent.UpdatemainSearch('SearchTreeSS')",true);
                     }
+                }
+                else if (blnOthersSearch)
+                {
+                    Common.ShowMessage(Resources.Resource.App_MessageTitle, Resources.messages.A49);
                 }
                 else if (objDB.cmdExecuteScalar("SELECT SSNAME FROM SAVESEARCH WHERE UPPER(SSNAME)='" + txtSSName.Text.ToString().Trim().ToUpper().Replace("'", "''").ToString() + "' AND SSNO<> '" + SID + "'", false).ToString() == "-1")
                 {
