@@ -53,6 +53,21 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void AnotherUsersSavedSearchIsNeitherShownNorRenamedOnSaveSearch()
+        {
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR3321', 'G3SSA', PASSWARD, '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR3322', 'G3SSB', PASSWARD, '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            Sql("INSERT INTO SAVESEARCH (SSNO, SSNAME, SOWNER, SECURITY, TYPEOFSEARCH, SHOWCRITERIA, SEARCHTEXT) VALUES ('SS3321', 'G3 Invoices of Bob', 'UR3322', '1', '0', 'Y', 'invoice')");
+            Login("G3SSA");
+            const string page = "SaveSearch.aspx?SID=SS3321E";
+            string form = Get(page);
+            Assert.DoesNotContain("G3 Invoices of Bob", form);
+            Post(page, form, "txtSSName", "G3 Renamed", "rdgSavesearch", "0", "btnOk", "OK");
+            Assert.Equal("G3 Invoices of Bob", Sql("SELECT SSNAME FROM SAVESEARCH WHERE SSNO = 'SS3321'"));
+            Assert.Equal("1", Sql("SELECT SECURITY FROM SAVESEARCH WHERE SSNO = 'SS3321'"));
+        }
+
+        [Fact]
         public void AHiddenColumnStaysHiddenAfterAPostBack()
         {
             LoginToExplorer();
