@@ -506,6 +506,10 @@ namespace EvlaVia
             {
                 UID = clsAppSetting.ApplicationSetting.UserID;
             }
+            else if (userid != clsAppSetting.ApplicationSetting.UserID)
+            {
+                return ""; // the signed-in user's own data only: another user's name, e-mail and signature are not handed out
+            }
             DBOperation.clsSQLDBOperation SQLDatabase = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
             try
             {
