@@ -37,6 +37,18 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void ThePadGivesTheSignedInUserHisOwnNameAndEmailOnly()
+        {
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, FULLNAME, EMAIL, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR3331', 'G3PADA', PASSWARD, 'Alma Pad', 'g3pada@example.test', '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, FULLNAME, EMAIL, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR3332', 'G3PADB', PASSWARD, 'Bert Pad', 'g3padb@example.test', '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            Login("G3PADA");
+            // the pad opened without a request asks for the session's user (000000)
+            Assert.Equal("g3pada@example.test", Call("Main.aspx/GetUserData", "{\"val\":\"EMAILID\",\"userid\":\"000000\"}"));
+            Assert.Equal("", Call("Main.aspx/GetUserData", "{\"val\":\"EMAILID\",\"userid\":\"UR3332\"}"));
+            Assert.Equal("", Call("Main.aspx/GetUserData", "{\"val\":\"FULLNAME\",\"userid\":\"UR3332\"}"));
+        }
+
+        [Fact]
         public void ASignerSignsADocumentOnThePadAndTheSenderFindsTheSignedCopyAsItsNewVersion()
         {
             // a PDF, and a request for one recipient with a signature field on its first page
