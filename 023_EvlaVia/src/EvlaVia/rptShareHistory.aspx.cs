@@ -255,6 +255,11 @@ namespace EvlaVia
                 SignRequestMaster _ObjDAL = new SignRequestMaster();
 
                 string tokenevents = string.IsNullOrEmpty(Request["tokenid"]) ? "" : Request["tokenid"].ToString().Trim();
+                // as the link reports above, the user's own requests only (an administrator sees every user's)
+                if (!clsAppSetting.ApplicationSetting.IsAdmin && Common.Query("SELECT TOKENID FROM SIGNREQUEST_MASTER WHERE TOKENID = @p0 AND USERID = @p1", tokenevents, clsAppSetting.ApplicationSetting.UserID).Rows.Count == 0)
+                {
+                    return;
+                }
                 SignCertificate Report = new SignCertificate();
                 string fileName = "Signature Certificate " + tokenevents;
                 string invalidChars = new string(Path.GetInvalidFileNameChars()) + new string(Path.GetInvalidPathChars());
