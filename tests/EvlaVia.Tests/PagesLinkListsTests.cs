@@ -74,6 +74,19 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void TheSigningCertificateReportShowsTheUsersOwnRequestOnly()
+        {
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR3341', 'G3CRTA', PASSWARD, '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR3342', 'G3CRTB', PASSWARD, '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            Sql("INSERT INTO SIGNREQUEST_MASTER (TOKENID, USERID, CREATED_DATE, STATUS, LASTACTIVITYDATE) VALUES ('G3CERTTOKEN41', 'UR3342', GETDATE(), 3, GETDATE())");
+            // the list's Signing certificate (TISIGNCERT) opens the report of the request: its link shows for its sender
+            Login("G3CRTB");
+            const string page = "rptShareHistory.aspx?LINK=SR&TOKENID=G3CERTTOKEN41";
+            Assert.Contains("WebForm1.aspx?tokenid=G3CERTTOKEN41", Get(page));
+            Assert.DoesNotContain("WebForm1.aspx?tokenid=G3CERTTOKEN41", Session("G3CRTA").GetStringAsync(site.Url + page).Result);
+        }
+
+        [Fact]
         public void ASecondPublicLinkOfAFileEditsTheFirst()
         {
             Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000939', 'deed38.txt', 'Deed', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x64656564, 'N')");
