@@ -34,6 +34,10 @@ namespace EvlaVia
                     JalraVex.SignRequestMaster reqMstr = new JalraVex.SignRequestMaster();
 
                     string tokenid = string.IsNullOrEmpty(Request["tokenid"]) ? "" : Request["tokenid"].ToString().Trim();
+                    if (!clsAppSetting.ApplicationSetting.IsAdmin && Common.Query("SELECT TOKENID FROM SIGNREQUEST_MASTER WHERE TOKENID = @p0 AND USERID = @p1", tokenid, clsAppSetting.ApplicationSetting.UserID).Rows.Count == 0)
+                    {
+                        tokenid = ""; // the user's own requests only (an administrator sees every user's)
+                    }
 
                     SignCertificate report = new SignCertificate();
                     DataSet ds = new DataSet();
