@@ -87,6 +87,18 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void TheSigningCertificatePageShowsTheUsersOwnRequestOnly()
+        {
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR3351', 'G3CRTC', PASSWARD, '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR3352', 'G3CRTD', PASSWARD, '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            Sql("INSERT INTO SIGNREQUEST_MASTER (TOKENID, USERID, CREATED_DATE, STATUS, LASTACTIVITYDATE) VALUES ('G3CERTTOKEN51', 'UR3352', GETDATE(), 3, GETDATE())");
+            Login("G3CRTD");
+            const string page = "WebForm41.aspx?tokenid=G3CERTTOKEN51";
+            Assert.Contains("WebForm1.aspx?tokenid=G3CERTTOKEN51", Get(page));
+            Assert.DoesNotContain("WebForm1.aspx?tokenid=G3CERTTOKEN51", Session("G3CRTC").GetStringAsync(site.Url + page).Result);
+        }
+
+        [Fact]
         public void ASecondPublicLinkOfAFileEditsTheFirst()
         {
             Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000939', 'deed38.txt', 'Deed', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x64656564, 'N')");
