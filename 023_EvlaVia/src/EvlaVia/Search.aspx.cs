@@ -20,6 +20,7 @@ namespace EvlaVia
         }
         System.Data.DataTable dtsearch;
         string SID;
+        bool blnOthersSearch; // SID names another user's saved search: only its owner or an administrator reads or changes it
         DataSet dsSearchSet;
         DataSet dsSaveSearch;
         protected void btnFreeSearch_Click(object sender, EventArgs e)
@@ -115,7 +116,8 @@ namespace EvlaVia
                     {
                         if ((SID).Count() == 6)
                         {
-                            if (!IsPostBack)
+                            blnOthersSearch = !clsAppSetting.ApplicationSetting.IsAdmin && Common.Query("SELECT SSNO FROM SAVESEARCH WHERE SSNO = @p0 AND SOWNER = @p1", SID, clsAppSetting.ApplicationSetting.UserID).Rows.Count == 0;
+                            if (!IsPostBack && !blnOthersSearch)
                             {
                                 this.FillSaveSearch(SID);
                             }
@@ -202,6 +204,11 @@ namespace EvlaVia
             {
                 if (SID != "R")
                 {
+                    if (blnOthersSearch)
+                    {
+                        Common.ShowMessage(Resources.Resource.App_MessageTitle, Resources.messages.A49);
+                        return;
+                    }
                     string chk1;
                     if (chkNameDesc.Checked)
                     {
