@@ -68,6 +68,20 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void AnotherUsersSavedSearchIsNeitherShownNorChangedOnSearch()
+        {
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR3333', 'G3SRA', PASSWARD, '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR3334', 'G3SRB', PASSWARD, '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            Sql("INSERT INTO SAVESEARCH (SSNO, SSNAME, SOWNER, SECURITY, TYPEOFSEARCH, SHOWCRITERIA, SFNAME, SCONT, SPROFILE, SEARCHTEXT) VALUES ('SS3331', 'G3 Bob words', 'UR3334', '1', '0', 'Y', 'Y', 'N', '0', 'g3 bob words')");
+            Login("G3SRA");
+            const string page = "Search.aspx?SID=SS3331";
+            string form = Get(page);
+            Assert.DoesNotContain("g3 bob words", form);
+            Post(page, form, "hdnfld", "g3 alice words", "btnRefineSave", "Save");
+            Assert.Equal("g3 bob words", Sql("SELECT SEARCHTEXT FROM SAVESEARCH WHERE SSNO = 'SS3331'"));
+        }
+
+        [Fact]
         public void AHiddenColumnStaysHiddenAfterAPostBack()
         {
             LoginToExplorer();
