@@ -30,6 +30,7 @@ namespace EvlaVia
         DataTable dtCriteria = new DataTable();
         private DataSet dsSearchSet;
         private string SID;
+        private bool blnOthersSearch; // SID names another user's saved search: only its owner or an administrator reads or changes it
         int ID = 1;
         private DataTable dtAdvSearch;
         private DataSet dsSaveSearch;
@@ -170,7 +171,8 @@ namespace EvlaVia
                         // edits.
                         if (SID.Count() == 6)
                         {
-                            if (!IsPostBack)
+                            blnOthersSearch = !clsAppSetting.ApplicationSetting.IsAdmin && Common.Query("SELECT SSNO FROM SAVESEARCH WHERE SSNO = @p0 AND SOWNER = @p1", SID, clsAppSetting.ApplicationSetting.UserID).Rows.Count == 0;
+                            if (!IsPostBack && !blnOthersSearch)
                             {
                                 FillAdvanceSaveSearch(SID);
                             }
@@ -1598,6 +1600,11 @@ namespace EvlaVia
                 // through the session and the parent window is asked to show the save dialog.
                 if (SID != "R")
                 {
+                    if (blnOthersSearch)
+                    {
+                        Common.ShowMessage(Resources.Resource.App_MessageTitle, Resources.messages.A49);
+                        return;
+                    }
                     EvlaVia.Classes.Search objSearch = new Classes.Search();
                     dsSaveSearch = objSearch.CreateSaveSearch();
                     FilldsSaveSearch();
