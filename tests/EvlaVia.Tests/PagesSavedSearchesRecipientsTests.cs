@@ -82,6 +82,20 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void AnotherUsersSavedSearchIsNeitherShownNorChangedOnAdvancedSearch()
+        {
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR3336', 'G3ASA', PASSWARD, '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR3337', 'G3ASB', PASSWARD, '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            Sql("INSERT INTO SAVESEARCH (SSNO, SSNAME, SOWNER, SECURITY, TYPEOFSEARCH, SHOWCRITERIA, SFNAME, SCONT, SPROFILE, SEARCHTEXT) VALUES ('SS3336', 'G3 Bob advanced', 'UR3337', '1', '1', 'Y', 'Y', 'N', '0', 'g3 bob words')");
+            Login("G3ASA");
+            const string page = "AdvancedSearch.aspx?SID=SS3336";
+            string form = Get(page);
+            Assert.DoesNotContain("g3 bob words", form);
+            Post(page, form, "txtAdvSearch", "g3 alice words", "btnSaveSearch", "Save search");
+            Assert.Equal("g3 bob words", Sql("SELECT SEARCHTEXT FROM SAVESEARCH WHERE SSNO = 'SS3336'"));
+        }
+
+        [Fact]
         public void AHiddenColumnStaysHiddenAfterAPostBack()
         {
             LoginToExplorer();
