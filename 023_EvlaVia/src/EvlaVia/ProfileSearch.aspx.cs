@@ -19,6 +19,7 @@ namespace EvlaVia
         DataTable dtdate, dtdateProf;
         DataTable dtFlag;
         string SID;
+        bool blnOthersSearch; // SID names another user's saved search: only its owner or an administrator reads or changes it
         DataSet dsSaveSearch;
         DataSet dsSearchSet;
         protected System.Web.UI.HtmlControls.HtmlForm form1;
@@ -137,7 +138,8 @@ namespace EvlaVia
                     {
                         if (SID.Count() == 6)
                         {
-                            if (!IsPostBack)
+                            blnOthersSearch = !clsAppSetting.ApplicationSetting.IsAdmin && Common.Query("SELECT SSNO FROM SAVESEARCH WHERE SSNO = @p0 AND SOWNER = @p1", SID, clsAppSetting.ApplicationSetting.UserID).Rows.Count == 0;
+                            if (!IsPostBack && !blnOthersSearch)
                                 FillProfileSaveSearch(SID);
                         }
                         else if (SID == "R")
@@ -1321,6 +1323,11 @@ namespace EvlaVia
             {
                 if (SID != "R")
                 {
+                    if (blnOthersSearch)
+                    {
+                        Common.ShowMessage(Resources.Resource.App_MessageTitle, Resources.messages.A49);
+                        return;
+                    }
 
 
                     EvlaVia.Classes.Search objsearch = new EvlaVia.Classes.Search();
