@@ -33,5 +33,19 @@ namespace EvlaVia.Tests
             Post("SaveSearch.aspx", Get("SaveSearch.aspx"), "txtSSName", "Quay132", "rdgSavesearch", "0", "btnOk", "OK");
             Assert.Equal("quay132", Sql("SELECT SEARCHTEXT FROM SAVESEARCH WHERE SSNAME = 'Quay132'"));
         }
+
+        [Fact]
+        public void AnotherUsersSavedSearchIsNeitherShownNorChangedOnProfileSearch()
+        {
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR3343', 'G3PSA', PASSWARD, '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR3344', 'G3PSB', PASSWARD, '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            Sql("INSERT INTO SAVESEARCH (SSNO, SSNAME, SOWNER, SECURITY, TYPEOFSEARCH, SHOWCRITERIA, SFNAME, SCONT, SPROFILE, SEARCHTEXT) VALUES ('SS3341', 'G3 Bob profile', 'UR3344', '1', '2', 'Y', 'Y', 'N', '0', 'g3 bob words')");
+            Login("G3PSA");
+            const string page = "ProfileSearch.aspx?SID=SS3341";
+            string form = Get(page);
+            Assert.DoesNotContain("g3 bob words", form);
+            Post(page, form, "cell0_1$txtContPropVal", "g3 alice words", "cell3_1$cmbFlag", "-1", "cmbProfile", "PF-999", "btnSaveRefinedCriteria", "Save refined criteria");
+            Assert.Equal("g3 bob words", Sql("SELECT SEARCHTEXT FROM SAVESEARCH WHERE SSNO = 'SS3341'"));
+        }
     }
 }
