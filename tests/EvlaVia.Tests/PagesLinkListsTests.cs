@@ -99,6 +99,25 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void TheLinkHistoryReportsShowTheUsersOwnLinksOnly()
+        {
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR3361', 'G3LNKA', PASSWARD, '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR3362', 'G3LNKB', PASSWARD, '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            Sql("INSERT INTO SHARE_LINKS (TOKENID, USERID, CREATIONDATE, DOCUMENTID) VALUES ('G3SHARETOKEN61', 'UR3362', GETDATE(), 'FL00000001')");
+            Sql("INSERT INTO REQUEST_LINKS (TOKENID, CREATEDBY, CREATIONDATE, TITLE, LOCATIONPATH) VALUES ('G3REQTOKEN61', 'UR3362', GETDATE(), 'G3 Uploads', 'Contracts')");
+            // the list's History (TIREPORTSL) of a shared link and of a request link: shown to the link's creator
+            const string shared = "rptShareHistory.aspx?LINK=SL&TOKENID=G3SHARETOKEN61", request = "rptShareHistory.aspx?LINK=RL&TOKENID=G3REQTOKEN61";
+            Login("G3LNKB");
+            Get("Main.aspx");   // the explorer opens the link libraries' connection
+            Assert.Contains("sharedlink.aspx?tokenid=G3SHARETOKEN61", Get(shared));
+            Assert.Contains("requestlink.aspx?tokenid=G3REQTOKEN61", Get(request));
+            HttpClient other = Session("G3LNKA");
+            other.GetStringAsync(site.Url + "Main.aspx").Wait();
+            Assert.DoesNotContain("sharedlink.aspx?tokenid=G3SHARETOKEN61", other.GetStringAsync(site.Url + shared).Result);
+            Assert.DoesNotContain("requestlink.aspx?tokenid=G3REQTOKEN61", other.GetStringAsync(site.Url + request).Result);
+        }
+
+        [Fact]
         public void ASecondPublicLinkOfAFileEditsTheFirst()
         {
             Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000939', 'deed38.txt', 'Deed', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x64656564, 'N')");
