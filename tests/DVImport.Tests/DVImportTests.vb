@@ -390,8 +390,8 @@ Public Class DVImportTests
         Dim a As String = NewFile("G5 payroll.txt", "payroll")
         SendToInvoices(a)
         Dim id As String = CStr(SqlServerFixture.Scalar("SELECT FILEID FROM CONTAINER WHERE FILENAME='G5 payroll.txt'"))
-        SqlServerFixture.Scalar("INSERT INTO SECURITYTEMPLATE (SECURITYID,USERID,URIGHTS) VALUES ('SE0000G501','UR0002','YYNNNNNNNNNN')")
-        SqlServerFixture.Scalar("UPDATE CONTAINER SET SECURITYID='SE0000G501' WHERE FILEID=@p0", id)
+        SqlServerFixture.Scalar("INSERT INTO SECURITYTEMPLATE (SECURITYID,USERID,URIGHTS) VALUES ('SE00144501','UR0002','YYNNNNNNNNNN')")
+        SqlServerFixture.Scalar("UPDATE CONTAINER SET SECURITYID='SE00144501' WHERE FILEID=@p0", id)
         Dim host As New Form
         Dim viewer As New valvoTix.valvoTix
         host.Controls.Add(viewer)
@@ -410,7 +410,7 @@ Public Class DVImportTests
         host.Dispose()
         Start()
         SqlServerFixture.Scalar("DELETE FROM CONTAINER")
-        SqlServerFixture.Scalar("DELETE FROM SECURITYTEMPLATE WHERE SECURITYID='SE0000G501'")
+        SqlServerFixture.Scalar("DELETE FROM SECURITYTEMPLATE WHERE SECURITYID='SE00144501'")
         Assert.False(opened)
         Assert.Contains(New Resources.ResourceManager("valvoTix.Resources", GetType(valvoTix.valvoTix).Assembly).GetString("A49"), texts)
     End Sub
@@ -425,8 +425,8 @@ Public Class DVImportTests
         End Using
         SendToInvoices(a)
         Dim id As String = CStr(SqlServerFixture.Scalar("SELECT FILEID FROM CONTAINER WHERE FILENAME='G5 ledger.pdf'"))
-        SqlServerFixture.Scalar("INSERT INTO SECURITYTEMPLATE (SECURITYID,USERID,URIGHTS) VALUES ('SE0000G502','UR0002','YYNNNNNNNNNN')")
-        SqlServerFixture.Scalar("UPDATE CONTAINER SET SECURITYID='SE0000G502' WHERE FILEID=@p0", id)
+        SqlServerFixture.Scalar("INSERT INTO SECURITYTEMPLATE (SECURITYID,USERID,URIGHTS) VALUES ('SE00144502','UR0002','YYNNNNNNNNNN')")
+        SqlServerFixture.Scalar("UPDATE CONTAINER SET SECURITYID='SE00144502' WHERE FILEID=@p0", id)
         Dim host As New Form
         Dim viewer As New EvneTor.PDFViewer
         host.Controls.Add(viewer)
@@ -445,7 +445,7 @@ Public Class DVImportTests
         host.Dispose()
         Start()
         SqlServerFixture.Scalar("DELETE FROM CONTAINER")
-        SqlServerFixture.Scalar("DELETE FROM SECURITYTEMPLATE WHERE SECURITYID='SE0000G502'")
+        SqlServerFixture.Scalar("DELETE FROM SECURITYTEMPLATE WHERE SECURITYID='SE00144502'")
         Assert.False(opened)
         Assert.Contains(New Resources.ResourceManager("EvneTor.My.Resources.Resources", GetType(EvneTor.PDFViewer).Assembly).GetString("A49"), texts)
     End Sub

@@ -259,9 +259,9 @@ namespace EvlaVia.Tests
         [Fact]
         public void APublicLinksPasswordPromptChecksThePasswordWithoutShowingIt()
         {
-            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FLG1000005', 'g1lease.txt', 'G1 lease', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x6C65617365, 'N')");
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00144005', 'g1lease.txt', 'G1 lease', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x6C65617365, 'N')");
             LoginToExplorer();
-            string token = Share("FLG1000005", new Dictionary<string, string> { { "chkPassword", "chkPassword" }, { "txtPwd", "G1Secret#5" }, { "txtConfPwd", "G1Secret#5" } });
+            string token = Share("FL00144005", new Dictionary<string, string> { { "chkPassword", "chkPassword" }, { "txtPwd", "G1Secret#5" }, { "txtConfPwd", "G1Secret#5" } });
             var stranger = Client(new CookieContainer());
             string page = "Password.aspx?TokenID=" + token, prompt = stranger.GetStringAsync(site.Url + page).Result;
             Assert.DoesNotContain("G1Secret#5", prompt);
@@ -272,13 +272,13 @@ namespace EvlaVia.Tests
         [Fact]
         public void APublicLinkListsNothingOnShowGridBeforeItsPasswordOrPastItsExpiry()
         {
-            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FLG1000006', 'g1terms.txt', 'G1 terms', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x7465726D73, 'N')");
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00144006', 'g1terms.txt', 'G1 terms', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x7465726D73, 'N')");
             LoginToExplorer();
-            string token = Share("FLG1000006", new Dictionary<string, string> { { "chkPassword", "chkPassword" }, { "txtPwd", "G1Secret#6" }, { "txtConfPwd", "G1Secret#6" } });
+            string token = Share("FL00144006", new Dictionary<string, string> { { "chkPassword", "chkPassword" }, { "txtPwd", "G1Secret#6" }, { "txtConfPwd", "G1Secret#6" } });
             var stranger = Client(new CookieContainer());
             string page = "SharedLink.aspx?TokenID=" + token;
             Assert.DoesNotContain("g1terms.txt", Post(stranger, page, stranger.GetStringAsync(site.Url + page).Result, new Dictionary<string, string> { { "__EVENTARGUMENT", "ShowGrid" } }));
-            Sql("INSERT INTO SHARELINK (TOKENID, FFID, USERID, SETPWD, EXPIREDT) VALUES ('G1expiredtoken06', 'FLG1000006', 'UR0001', 0, DATEADD(DAY, -2, GETDATE()))");
+            Sql("INSERT INTO SHARELINK (TOKENID, FFID, USERID, SETPWD, EXPIREDT) VALUES ('G1expiredtoken06', 'FL00144006', 'UR0001', 0, DATEADD(DAY, -2, GETDATE()))");
             page = "SharedLink.aspx?TokenID=G1expiredtoken06";
             Assert.DoesNotContain("g1terms.txt", Post(stranger, page, stranger.GetStringAsync(site.Url + page).Result, new Dictionary<string, string> { { "__EVENTARGUMENT", "ShowGrid" } }));
         }
@@ -286,13 +286,13 @@ namespace EvlaVia.Tests
         [Fact]
         public void APublicLinkToAFolderOpensThatFolderAndNoOther()
         {
-            Sql("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERDESC, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('FDG1000016', 'G1Minutes', 'G1 minutes', '0', GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N')");
-            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FLG1000016', 'g1minutes.txt', 'G1 minutes', 'FDG1000016', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x6D696E73, 'N')");
+            Sql("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERDESC, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, ICONID, HASCHILD, FOLDERDELETEFLAG) VALUES ('FD00144016', 'G1Minutes', 'G1 minutes', '0', GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N')");
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00144016', 'g1minutes.txt', 'G1 minutes', 'FD00144016', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x6D696E73, 'N')");
             LoginToExplorer();
-            string token = Share("FDG1000016", new Dictionary<string, string>());
+            string token = Share("FD00144016", new Dictionary<string, string>());
             var stranger = Client(new CookieContainer());
             string page = "SharedLink.aspx?TokenID=" + token, shared = stranger.GetStringAsync(site.Url + page).Result;
-            Assert.Matches("<td[^>]*>g1minutes.txt</td>", WebUtility.HtmlDecode(Post(stranger, page, shared, new Dictionary<string, string> { { "__EVENTARGUMENT", "ExpandGrid##FDG1000016" } })));
+            Assert.Matches("<td[^>]*>g1minutes.txt</td>", WebUtility.HtmlDecode(Post(stranger, page, shared, new Dictionary<string, string> { { "__EVENTARGUMENT", "ExpandGrid##FD00144016" } })));
             Assert.DoesNotContain("offer.txt", Post(stranger, page, shared, new Dictionary<string, string> { { "__EVENTARGUMENT", "ExpandGrid##FD00000001" } }));
             Assert.DoesNotContain("offer.txt", Post(stranger, page, shared, new Dictionary<string, string> { { "__EVENTARGUMENT", "Up##FD00000001##8" } }));
         }
@@ -300,22 +300,22 @@ namespace EvlaVia.Tests
         [Fact]
         public void APublicLinksPreviewShowsItsOwnFileAndNoOther()
         {
-            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FLG1000024', 'g1brief.txt', 'G1 brief', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x6272696566, 'N')");
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00144024', 'g1brief.txt', 'G1 brief', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x6272696566, 'N')");
             LoginToExplorer();
-            string token = Share("FLG1000024", new Dictionary<string, string>());
+            string token = Share("FL00144024", new Dictionary<string, string>());
             var stranger = Client(new CookieContainer());
             string page = "SharedLink.aspx?TokenID=" + token, shared = stranger.GetStringAsync(site.Url + page).Result;
             string preview(string arg) => Post(stranger, page, shared, new Dictionary<string, string> { { "__EVENTTARGET", "cbViewer" }, { "__EVENTARGUMENT", arg }, { "xlsSize", "{\"xlsHeight\":600,\"xlsWidth\":800}" } });
-            Assert.Contains(">brief</textarea>", preview("FLG1000024||g1brief.txt||L"));
+            Assert.Contains(">brief</textarea>", preview("FL00144024||g1brief.txt||L"));
             Assert.DoesNotContain(">hello</textarea>", preview("FL00000001||offer.txt||L"));
         }
 
         [Fact]
         public void TheRequestLinkPageOpensNoPublicLinkWithoutItsPassword()
         {
-            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FLG1000007', 'g1offer.txt', 'G1 offer', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x6F66666572, 'N')");
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00144007', 'g1offer.txt', 'G1 offer', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x6F66666572, 'N')");
             LoginToExplorer();
-            string token = Share("FLG1000007", new Dictionary<string, string> { { "chkPassword", "chkPassword" }, { "txtPwd", "G1Secret#7" }, { "txtConfPwd", "G1Secret#7" } });
+            string token = Share("FL00144007", new Dictionary<string, string> { { "chkPassword", "chkPassword" }, { "txtPwd", "G1Secret#7" }, { "txtConfPwd", "G1Secret#7" } });
             var stranger = Client(new CookieContainer());
             stranger.PostAsync(site.Url + "requestlink.aspx/GenerateTokenWithPrefix", new StringContent("{\"tokenid\":\"" + token + "\"}", System.Text.Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Wait();
             string page = "SharedLink.aspx?TokenID=" + token;
