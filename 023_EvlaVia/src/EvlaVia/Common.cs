@@ -272,6 +272,18 @@ namespace EvlaVia
             return group;
         }
 
+        /// <summary>Saved search SSNO is another user's and the signed-in user no administrator: he neither reads nor changes it.</summary>
+        public static bool IsOthersSavedSearch(string ssno)
+        {
+            return !clsAppSetting.ApplicationSetting.IsAdmin && Query("SELECT SSNO FROM SAVESEARCH WHERE SSNO = @p0 AND SOWNER = @p1", ssno, CurrentUserID).Rows.Count == 0;
+        }
+
+        /// <summary>Signature request TOKENID is another user's and the signed-in user no administrator: its reports are not his.</summary>
+        public static bool IsOthersSignRequest(string tokenid)
+        {
+            return !clsAppSetting.ApplicationSetting.IsAdmin && Query("SELECT TOKENID FROM SIGNREQUEST_MASTER WHERE TOKENID = @p0 AND USERID = @p1", tokenid, CurrentUserID).Rows.Count == 0;
+        }
+
         /// <summary>FileFolderRight of a listed row of the signed-in user (administrators hold every right).</summary>
         public static bool FileFolderRight(string Secuid, string OwnId, RIGHT FR, string strFileiD, DataRow[] drsecTable)
         {

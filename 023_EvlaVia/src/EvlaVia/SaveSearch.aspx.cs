@@ -30,7 +30,7 @@ namespace EvlaVia
                 if (!string.IsNullOrEmpty(Request["SID"]))
                 {
                     SID = Request["SID"].Trim().Replace("'", "''");
-                    blnOthersSearch = !clsAppSetting.ApplicationSetting.IsAdmin && Common.Query("SELECT SSNO FROM SAVESEARCH WHERE SSNO = @p0 AND SOWNER = @p1", SID.EndsWith("E") || SID.EndsWith("R") ? SID.Substring(0, SID.Length - 1) : SID, clsAppSetting.ApplicationSetting.UserID).Rows.Count == 0;
+                    blnOthersSearch = Common.IsOthersSavedSearch(SID.EndsWith("E") || SID.EndsWith("R") ? SID.Substring(0, SID.Length - 1) : SID);
                     if (SID.EndsWith("E") || SID.EndsWith("R") && SID != "RR")
                     {
                         SID = SID.Substring(0, SID.Length-1);

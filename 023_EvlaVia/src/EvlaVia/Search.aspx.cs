@@ -116,7 +116,7 @@ namespace EvlaVia
                     {
                         if ((SID).Count() == 6)
                         {
-                            blnOthersSearch = !clsAppSetting.ApplicationSetting.IsAdmin && Common.Query("SELECT SSNO FROM SAVESEARCH WHERE SSNO = @p0 AND SOWNER = @p1", SID, clsAppSetting.ApplicationSetting.UserID).Rows.Count == 0;
+                            blnOthersSearch = Common.IsOthersSavedSearch(SID);
                             if (!IsPostBack && !blnOthersSearch)
                             {
                                 this.FillSaveSearch(SID);

@@ -34,7 +34,7 @@ namespace EvlaVia
                     JalraVex.SignRequestMaster reqMstr = new JalraVex.SignRequestMaster();
 
                     string tokenid = string.IsNullOrEmpty(Request["tokenid"]) ? "" : Request["tokenid"].ToString().Trim();
-                    if (!clsAppSetting.ApplicationSetting.IsAdmin && Common.Query("SELECT TOKENID FROM SIGNREQUEST_MASTER WHERE TOKENID = @p0 AND USERID = @p1", tokenid, clsAppSetting.ApplicationSetting.UserID).Rows.Count == 0)
+                    if (Common.IsOthersSignRequest(tokenid))
                     {
                         tokenid = ""; // the user's own requests only (an administrator sees every user's)
                     }

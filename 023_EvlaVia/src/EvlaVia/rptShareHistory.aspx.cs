@@ -256,7 +256,7 @@ namespace EvlaVia
 
                 string tokenevents = string.IsNullOrEmpty(Request["tokenid"]) ? "" : Request["tokenid"].ToString().Trim();
                 // as the link reports above, the user's own requests only (an administrator sees every user's)
-                if (!clsAppSetting.ApplicationSetting.IsAdmin && Common.Query("SELECT TOKENID FROM SIGNREQUEST_MASTER WHERE TOKENID = @p0 AND USERID = @p1", tokenevents, clsAppSetting.ApplicationSetting.UserID).Rows.Count == 0)
+                if (Common.IsOthersSignRequest(tokenevents))
                 {
                     return;
                 }
