@@ -79,10 +79,10 @@ Public Class SharedMMF
             'Convert object to Byte Array to ease write in MMF
             Dim buffer As Byte() = ObjectToByteArray(objectData)
 
-            'You can name your memory mapped file... if the file exists, it will be opened, otherwise it will be created
-            Dim created As MemoryMappedFile = MemoryMappedFile.CreateOrOpen(GetMapName(mapname), buffer.Length)
+            'The map this process holds is let go first: an open map keeps the size it was made with, so a longer
+            'record would not fit. If the map still exists, it will be opened, otherwise it will be created
             If mmf IsNot Nothing Then mmf.Dispose()
-            mmf = created
+            mmf = MemoryMappedFile.CreateOrOpen(GetMapName(mapname), buffer.Length)
 
             Using mma As MemoryMappedViewAccessor = mmf.CreateViewAccessor(0, buffer.Length)
                 'Write byte array to MMF
