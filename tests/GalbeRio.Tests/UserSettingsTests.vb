@@ -22,4 +22,19 @@ Public Class UserSettingsTests
         Assert.Equal("True", doc.SelectSingleNode("//startdocs").InnerText)
         Assert.Equal("", XMLFlags.getXml("CheckoutPath"))
     End Sub
+
+    ' A record longer than the first one written to the server map (one DSN's name, then the list of 300 DSNs that the
+    ' 64-bit helper writes there, longer than the map's first 4 KB page) is stored, and read back.
+    <Fact>
+    Public Sub ALongerRecordReplacesTheFirstOneInTheMap()
+        ModMain.show_error = False
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "dvsb-tests-appdata")).FullName)
+        SharedMMF.WriteTagToMMFServer(SharedMMF.constMMFServer.dsnname, "Sales")
+        Assert.Equal("Sales", CType(SharedMMF.ReadObjectFromMMF(SharedMMF.MapMode.Server), MMFVariablesServer).dsnname)
+        Dim names(299) As String
+        For i As Integer = 0 To 299 : names(i) = "Branch " & (i + 1).ToString("000") & " accounts" : Next
+        Dim list As String = String.Join("♠", names)
+        SharedMMF.WriteTagToMMFServer(SharedMMF.constMMFServer.dsnname, list)
+        Assert.Equal(list, CType(SharedMMF.ReadObjectFromMMF(SharedMMF.MapMode.Server), MMFVariablesServer).dsnname)
+    End Sub
 End Class
