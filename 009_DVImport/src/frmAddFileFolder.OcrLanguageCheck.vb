@@ -811,7 +811,7 @@ Partial Public Class frmAddFileFolder
                                 Return True
                             Else
                                 Check_OCR_langauage = False
-                                tbtnVietnamese.Down = False
+                                tbtnTurkish.Down = False
                                 XtraMessageBox.Show(MainModule.Message("A346"), strDVTitleClient, MessageBoxButtons.OK, MessageBoxIcon.Error)
                             End If
                         End If
