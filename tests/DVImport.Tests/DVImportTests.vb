@@ -477,4 +477,35 @@ Public Class DVImportTests
                      CStr(SqlServerFixture.Scalar("SELECT DATEDIFF(MINUTE, D.ASSIGNEDDATE, D.DUEDATE) FROM WFINSTANCEDETAILS D INNER JOIN WFINSTANCEMASTER I ON I.PROCESSID=D.PROCESSID WHERE I.DOCIDS=@p0", id))})
         SqlServerFixture.Scalar("DELETE FROM CONTAINER")
     End Sub
+
+    ' Turkish picked in the OCR languages while its recognition data is not to be had (no tesseract data under the code
+    ' the download looks for, so it closes with Cancel): Turkish is released, and Vietnamese, pressed before, stays.
+    <Fact>
+    Public Sub TurkishWhoseDataIsNotFetchedIsReleasedAndTheOtherLanguageStays()
+        Dim ocr As String = Path.Combine(Application.StartupPath, "OCR", "tur.traineddata")
+        If File.Exists(ocr) Then File.Delete(ocr)
+        Dim code As String = MainModule.Tesseract_Dict("TURKISH")
+        MainModule.Tesseract_Dict("TURKISH") = "tur_missing"
+        Dim a As String = NewFile("turkish.txt", "merhaba")
+        Dim turkish As Boolean = True, vietnamese As Boolean, texts As List(Of String) = Nothing
+        Try
+            ' Yes to "download it?", then the failed download's message
+            Using bx As New Boxes(DialogResult.Yes)
+                bx.On(Of frmAddFileFolder)(Sub(f)
+                                               f.tbtnVietnamese.Down = True
+                                               f.tbtnTurkish.PerformClick()
+                                               turkish = f.tbtnTurkish.Down
+                                               vietnamese = f.tbtnVietnamese.Down
+                                               f.cmdCancel.PerformClick()
+                                           End Sub)
+                Call New clsIPC().MessageParse("SENDTODVSB?" & a)
+                texts = bx.Texts
+            End Using
+        Finally
+            MainModule.Tesseract_Dict("TURKISH") = code
+        End Try
+        Assert.Equal({Boxes.Msg("A338"), Boxes.Msg("A346")}, texts)
+        Assert.False(turkish)
+        Assert.True(vietnamese)
+    End Sub
 End Class
