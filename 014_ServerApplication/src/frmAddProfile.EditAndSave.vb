@@ -219,7 +219,7 @@ Partial Public Class frmAddProfile
                     ' This reads the selected rows, so it must run before the assigned rows are
                     ' deleted below. Only the first matching rule row per property is removed and queued.
                     For Each intRuleRow As Integer In intSelRows
-                        Dim delete_extrule() As DataRow = dt_exttable.Select("PROPERTYIDS LIKE '%" & gvAssgProp.GetRowCellValue(intRuleRow, "PROPERTYID") & "%'")
+                        Dim delete_extrule() As DataRow = dt_exttable.Select("',' + PROPERTYIDS + ',' LIKE '%," & gvAssgProp.GetRowCellValue(intRuleRow, "PROPERTYID") & ",%'")
                         If delete_extrule.Length > 0 Then
                             dt_exttable.Rows.Remove(delete_extrule(0))
                             delete_ExtRules.Add(gvAssgProp.GetRowCellValue(intRuleRow, "EXTERNALID"))
