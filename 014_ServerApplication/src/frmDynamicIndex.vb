@@ -1341,7 +1341,7 @@ Public Class frmDynamicIndex
                     If Not lkpIndependentDVIndexes.EditValue = "" Then
                         If Not (ruleID = dt_ext.Rows(k).Item("ID").ToString.ToUpper(Cl_En)) Then
 
-                            If dt_ext.Rows(k).Item("PROPERTYIDS").ToString.Contains(lkpIndependentDVIndexes.EditValue.ToString) Then
+                            If dt_ext.Rows(k).Item("PROPERTYIDS").ToString.Split(","c).Contains(lkpIndependentDVIndexes.EditValue.ToString) Then
                                 XtraMessageBox.Show(Message("EXT9"), GalbeRio.strDVTitleServer, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                                 Exit Sub
                             End If
