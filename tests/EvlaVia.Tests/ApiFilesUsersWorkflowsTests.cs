@@ -158,7 +158,7 @@ namespace EvlaVia.Tests
             // the mobile client's folder list shows it
             Assert.Contains("<FID>" + id + "</FID>", Get("DV_FillFoldersFiles?TokenID=" + token + "&FFID=FD00000001&UserID=UR0001"));
             // in two steps: the content kept in the site's upload folder under a stamped name, then stored under that name
-            string kept = Regex.Match(http.PostAsync(site.Url + "MelranexAPI/NewFileStep1?Name=second.txt&Pdf=N", Bytes("in two steps")).Result
+            string kept = Regex.Match(http.PostAsync(site.Url + "MelranexAPI/NewFileStep1?TokenID=" + token + "&Name=second.txt&Pdf=N", Bytes("in two steps")).Result
                 .Content.ReadAsStringAsync().Result, "<StatusCode>0</StatusCode><Message>([^<]+)</Message>").Groups[1].Value;
             Assert.EndsWith("second.txt", kept);
             Assert.Contains("<StatusCode>0</StatusCode>", Post("NewFileStep2", "Name", "second.txt", "ParentID", "FD00000001", "TimeStampFileName", kept, "TokenID", token));

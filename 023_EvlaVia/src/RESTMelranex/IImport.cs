@@ -69,8 +69,8 @@ namespace RESTMelranex
 
         //11
         [OperationContract]
-        [WebInvoke(ResponseFormat = WebMessageFormat.Xml, Method = "POST", UriTemplate = "NewFileStep1?Name={Name}&Pdf={Pdf}")]
-        Upload NewFileStep1(String Name, String Pdf, Stream FileStream);
+        [WebInvoke(ResponseFormat = WebMessageFormat.Xml, Method = "POST", UriTemplate = "NewFileStep1?TokenID={TokenID}&Name={Name}&Pdf={Pdf}")]
+        Upload NewFileStep1(String TokenID, String Name, String Pdf, Stream FileStream);
 
         //12
         [OperationContract]

@@ -33,11 +33,21 @@ namespace RESTMelranex
         IFillWorkFlow, IProfile_extended, IProfile_mappings
     {
         #region Step1
-        public Upload NewFileStep1(string Name, string Pdf, System.IO.Stream FileStream)
+        public Upload NewFileStep1(string TokenID, string Name, string Pdf, System.IO.Stream FileStream)
         {
             Upload objUpload = new Upload();
             try
             {
+                //check for token exists..............
+                if (!cacheExist(TokenID))
+                {
+                    arrResponse = new ArrayList();
+                    arrResponse.Add("1");
+                    arrResponse.Add(InvalidTokenResponse);
+                    objUpload.Result = getAllResponse(arrResponse);
+                    return objUpload;
+                }
+
                 //generating unique prefix concate with the file name...
                 string rnd = Guid.NewGuid().ToString("N") + Name;
 
