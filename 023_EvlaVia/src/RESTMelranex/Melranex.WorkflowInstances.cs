@@ -140,6 +140,15 @@ namespace RESTMelranex
                 DB = new DBOperation.clsSQLDBOperation(connStr);
                 DB.OpenConnection();
 
+                if (!IsWFInstanceOfUser(userId, Convert.ToInt32(InstanceID)))
+                {
+                    arrResponse = new ArrayList();
+                    arrResponse.Add("1");
+                    arrResponse.Add(common_security_msg);
+                    objWFList.Result = getAllResponse(arrResponse);
+                    return objWFList;
+                }
+
                 _dsWFList = DB.storeProcedureDataset("WF_GETWORKINSTANCEDETAILS", arrParam, arrValue, null, null, null, null);
                 if (_dsWFList.Tables[0].Rows.Count > 0)
                 {
@@ -362,6 +371,25 @@ namespace RESTMelranex
                 return objWFList;
             }
             finally { ResponseFormat = WebOperationContext.Current.IncomingRequest.UriTemplateMatch.QueryParameters["Format"]; WebOperationContext.Current.OutgoingResponse.Format = getReturnResponse(ResponseFormat); }
+        }
+
+        /// <summary>
+        /// True when the user is an administrator or finds the instance in one of his workflow lists (WorkFlowList's
+        /// modes: assigned to him, participated in, managed or watched), as the web client's InstanceFound asks.
+        /// Reads through the open connection DB.
+        /// </summary>
+        private bool IsWFInstanceOfUser(string UserID, int InstanceID)
+        {
+            if (EvlaVia.Common.IsAdmin(UserID))
+                return true;
+            for (short Mode = 0; Mode <= 2; Mode++)
+            {
+                ArrayList param = new ArrayList { "INTID", "USERID" };
+                ArrayList value = new ArrayList { Mode, UserID };
+                if (DB.storeProcedureDataset("WF_FILLWORKFLOW", param, value, null, null, null, null).Tables[0].Select("INSTANCEID=" + InstanceID).Length > 0)
+                    return true;
+            }
+            return false;
         }
         #endregion
     }
