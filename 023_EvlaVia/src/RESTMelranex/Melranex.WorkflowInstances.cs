@@ -289,6 +289,14 @@ namespace RESTMelranex
                 JalraVex.MelranexWorkflow.WFInstance obWFInstance = new JalraVex.MelranexWorkflow.WFInstance(Convert.ToInt32(InstanceID));
                 DB = new DBOperation.clsSQLDBOperation(connStr);
                 DB.OpenConnection();
+                if (!IsWFInstanceOfUser(GetUserID(TokenID), Convert.ToInt32(InstanceID)))
+                {
+                    arrResponse = new ArrayList();
+                    arrResponse.Add("1");
+                    arrResponse.Add(common_security_msg);
+                    objWFList.Result = getAllResponse(arrResponse);
+                    return objWFList;
+                }
                 _dsWFList = DB.storeProcedureDataset("API_WF_GETWFDOCSLIST", arrParam, arrValue, null, null, null, null);
                 List<WfDocsList> objList = new List<WfDocsList>();
                 WfDocsList objDocList = new WfDocsList();
