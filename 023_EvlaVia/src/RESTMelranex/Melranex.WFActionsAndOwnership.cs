@@ -72,6 +72,15 @@ namespace RESTMelranex
                 var lstPreviousDetails = new List<WFPreviousDetail>();
                 DB = new clsSQLDBOperation(connStr);
                 DB.OpenConnection();
+                if (!IsWFInstanceOfUser(strUID, Convert.ToInt32(InstanceID)))
+                {
+                    API_WFActionDetail objresult = new API_WFActionDetail();
+                    arrResponse = new ArrayList();
+                    arrResponse.Add("1");
+                    arrResponse.Add(common_security_msg);
+                    objresult.Result = getAllResponse(arrResponse);
+                    return objresult;
+                }
 
                 if (objCurInstanceDetails.PrevProcessID == 0)
                 {
