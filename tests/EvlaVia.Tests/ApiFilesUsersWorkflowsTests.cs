@@ -169,6 +169,15 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void TheApisFirstUploadStepRefusesAClientWithoutAValidToken()
+        {
+            string answer = http.PostAsync(site.Url + "MelranexAPI/NewFileStep1?TokenID=" + System.Guid.NewGuid() + "&Name=stranger9463001.txt&Pdf=N",
+                Bytes("not asked for")).Result.Content.ReadAsStringAsync().Result;
+            Assert.Contains("<StatusCode>1</StatusCode>", answer);
+            Assert.DoesNotContain("stranger9463001.txt", answer);
+        }
+
+        [Fact]
         public void BehindATokenTheApiImportsAFileIntoASectionOfALongName()
         {
             Sql("INSERT INTO FOLDERSTRUCTURE (FOLDERID, FOLDERNAME, FOLDERHEADER, FOLDERCREATEDATE, FOLDERMODIFIEDDATE, OWNERID, FOLDERDELETEFLAG) VALUES ('FD13480001', 'Letters1348', '0', GETDATE(), GETDATE(), 'UR0001', 'N')");
