@@ -115,6 +115,26 @@ namespace EvlaVia.Tests
             Assert.Contains("sign the order", steps);
         }
 
+        /// <summary>Two runs of a document: one whose step the administrator takes (and commented), one that waits for CLERK.</summary>
+        void TwoRuns(int admins, int clerks)
+        {
+            Sql("INSERT INTO WFINSTANCEMASTER (INSTANCEID, WFID, WFNAME_LOG, DOCIDS, INITIATEDATE, INITIATEDBY_LOG, PROCESSID, CURRENTSTEP, CURRENTSTEPNAME) VALUES (" + admins + ", 'WF09463001', 'Pay', 'FL00000001', GETDATE(), 'ADMIN', " + admins + ", 'ST09463001', 'Sign'), (" + clerks + ", 'WF09463001', 'Pay', 'FL00000001', GETDATE(), 'ADMIN', " + clerks + ", 'ST09463001', 'Sign')");
+            Sql("INSERT INTO WFINSTANCEDETAILS (PROCESSID, INSTANCEID, STEPID, STEPNAME_LOG, STEPINSTRUCTIONS_LOG, ASSIGNEDDATE, DUEDATE, PARTICIPANTLIST_LOG, NEXTPARTICIPANT) VALUES (" + admins + ", " + admins + ", 'ST09463001', 'Sign', 'sign the pay rise', GETDATE(), GETDATE(), 'UR0001', 'UR0001'), (" + clerks + ", " + clerks + ", 'ST09463001', 'Sign', 'sign the leave', GETDATE(), GETDATE(), 'UR0002', 'UR0002')");
+            Sql("INSERT INTO WFUSERACTIONS (USERACTIONID, PROCESSID, ACTIONBY_LOG, ACTIONDATE, TRANSITIONNAME_LOG, COMMENTS, STEPNAME) VALUES (" + admins + ", " + admins + ", 'ADMIN', GETDATE(), 'Approve', 'rise agreed', 'Sign')");
+        }
+
+        [Fact]
+        public void BehindATokenTheApiGivesAWorkflowRunsStepsOnlyToItsUsers()
+        {
+            TwoRuns(9463001, 9463002);
+            string clerk = Token("UR0002", "CLERK");
+            string other = Get("GetWFDetailsbyInstanceID?TokenID=" + clerk + "&InstanceID=9463001");
+            Assert.Contains("<StatusCode>1</StatusCode>", other);
+            Assert.DoesNotContain("sign the pay rise", other);
+            Assert.Contains("sign the leave", Get("GetWFDetailsbyInstanceID?TokenID=" + clerk + "&InstanceID=9463002"));
+            Assert.Contains("sign the pay rise", Get("GetWFDetailsbyInstanceID?TokenID=" + Token() + "&InstanceID=9463001"));
+        }
+
         [Fact]
         public void AWorkflowRunsActionDetailsListAPreviousActionThatHasNoDate()
         {
