@@ -136,6 +136,18 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void BehindATokenTheApiGivesAWorkflowRunsDocumentsOnlyToItsUsers()
+        {
+            TwoRuns(9463003, 9463004);
+            string clerk = Token("UR0002", "CLERK");
+            string other = Get("GetWFDocListByInstanceID?TokenID=" + clerk + "&InstanceID=9463003");
+            Assert.Contains("<StatusCode>1</StatusCode>", other);
+            Assert.DoesNotContain("<FID>FL00000001</FID>", other);
+            Assert.Contains("<FID>FL00000001</FID>", Get("GetWFDocListByInstanceID?TokenID=" + clerk + "&InstanceID=9463004"));
+            Assert.Contains("<FID>FL00000001</FID>", Get("GetWFDocListByInstanceID?TokenID=" + Token() + "&InstanceID=9463003"));
+        }
+
+        [Fact]
         public void AWorkflowRunsActionDetailsListAPreviousActionThatHasNoDate()
         {
             Sql("INSERT INTO WFINSTANCEMASTER (INSTANCEID, WFID, WFNAME_LOG, DOCIDS, INITIATEDATE, INITIATEDBY_LOG, PROCESSID, CURRENTSTEP, CURRENTSTEPNAME) VALUES (951, 'WF95000001', 'Leave', 'FL00000001', GETDATE(), 'ADMIN', 9512, 'ST00000952', 'Grant')");
