@@ -148,6 +148,18 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void BehindATokenTheApiGivesAWorkflowRunsActionDetailsOnlyToItsUsers()
+        {
+            TwoRuns(9463005, 9463006);
+            string clerk = Token("UR0002", "CLERK");
+            string other = Get("GetWFActionDetails?TokenID=" + clerk + "&InstanceID=9463005");
+            Assert.Contains("<StatusCode>1</StatusCode>", other);
+            Assert.DoesNotContain("<ProcessID>", other);
+            Assert.Contains("<ProcessID>9463006</ProcessID>", Get("GetWFActionDetails?TokenID=" + clerk + "&InstanceID=9463006"));
+            Assert.Contains("<ProcessID>9463005</ProcessID>", Get("GetWFActionDetails?TokenID=" + Token() + "&InstanceID=9463005"));
+        }
+
+        [Fact]
         public void AWorkflowRunsActionDetailsListAPreviousActionThatHasNoDate()
         {
             Sql("INSERT INTO WFINSTANCEMASTER (INSTANCEID, WFID, WFNAME_LOG, DOCIDS, INITIATEDATE, INITIATEDBY_LOG, PROCESSID, CURRENTSTEP, CURRENTSTEPNAME) VALUES (951, 'WF95000001', 'Leave', 'FL00000001', GETDATE(), 'ADMIN', 9512, 'ST00000952', 'Grant')");
