@@ -121,7 +121,7 @@ namespace EvlaVia.SignRequest
                             for (int i = 0; i < ds.Tables[2].Rows.Count; i++)
                             {
                                 HtmlGenericControl list_item = new HtmlGenericControl("li");
-                                list_item.InnerHtml = ds.Tables[2].Rows[i]["FILENAME"].ToString();
+                                list_item.InnerText = ds.Tables[2].Rows[i]["FILENAME"].ToString();
                                 docnames.Controls.Add(list_item);
                             }
                             ViewState["DOCS"] = ds.Tables[2];
