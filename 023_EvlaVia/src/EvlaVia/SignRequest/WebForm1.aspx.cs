@@ -159,7 +159,7 @@ namespace EvlaVia.SignRequest
                             for (int i = 0; i < dt.Rows.Count; i++)
                             {
                                 HtmlGenericControl list_item = new HtmlGenericControl("li");
-                                list_item.InnerHtml = dt.Rows[i]["FILENAME"].ToString();
+                                list_item.InnerText = dt.Rows[i]["FILENAME"].ToString();
                                 docnames.Controls.Add(list_item);
                             }
                             if (dt.Rows.Count == 1)
