@@ -540,7 +540,7 @@ namespace EvlaVia
                     }
                 }
 
-                string strFullFile = path.Replace("\\", "\\\\").Replace("\"", "\\\"").Replace("'", "'");
+                string strFullFile = HttpUtility.JavaScriptStringEncode(path);
                 strFullFile = strFullFile.Replace("&", "♠");
                 ScriptManager.RegisterClientScriptBlock(this, this.GetType(), "", "DownloadZip('" + strFullFile + "');", true);
             }
