@@ -675,8 +675,9 @@ namespace EvlaVia
                                         else
                                         {
                                             // The password is encrypted before storing;
-                                            // LoadEmailAlertSettings decrypts it.
-                                            if (!UpdateAlertFlag("SMTPPWD", GalbeRio.ModMain.EncryptString(txtSMTPPwd.Text.Trim()), DBNull.Value))
+                                            // LoadEmailAlertSettings decrypts it. A password box comes back
+                                            // empty when none is typed: the stored password then stays.
+                                            if (!UpdateAlertFlag("SMTPPWD", txtSMTPPwd.Text.Trim() == "" ? Convert.ToString(DB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='SMTPPWD'")) : GalbeRio.ModMain.EncryptString(txtSMTPPwd.Text.Trim()), DBNull.Value))
                                             {
                                                 txtSMTPPwd.Focus();
                                                 blnerror = true;
