@@ -197,9 +197,10 @@ namespace EvlaVia
                     dtRow = dtServerSettings.Select("TAGNAME ='SMTPPWD'");
                     if (dtRow[0]["TAGVAL"].ToString() != null)
                     {
-                        // The password is stored encrypted and is decrypted for display.
-                        // btnSaveSMTP_Click encrypts it again with EncryptString before storing.
-                        txtSMTPPwd.Text = GalbeRio.ModMain.DecryptStringWeb(dtRow[0]["TAGVAL"].ToString());
+                        // The stored password stays on the server: the box's text goes to the browser
+                        // with the page's state, so the box is left empty (btnSaveSMTP_Click keeps the
+                        // stored password while it is empty).
+                        txtSMTPPwd.Text = "";
                     }
                     else
                     {
@@ -674,9 +675,8 @@ namespace EvlaVia
                                         }
                                         else
                                         {
-                                            // The password is encrypted before storing;
-                                            // LoadEmailAlertSettings decrypts it. A password box comes back
-                                            // empty when none is typed: the stored password then stays.
+                                            // The password is encrypted before storing. The box is empty
+                                            // when none is typed: the stored password then stays.
                                             if (!UpdateAlertFlag("SMTPPWD", txtSMTPPwd.Text.Trim() == "" ? Convert.ToString(DB.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='SMTPPWD'")) : GalbeRio.ModMain.EncryptString(txtSMTPPwd.Text.Trim()), DBNull.Value))
                                             {
                                                 txtSMTPPwd.Focus();
