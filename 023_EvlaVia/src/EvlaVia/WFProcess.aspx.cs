@@ -70,7 +70,7 @@ namespace EvlaVia
             try
             {
 
-                ScriptManager.RegisterClientScriptBlock(this, GetType(), "alert", "blnStartup=true;msgProcess='" + strMsg + "'", true);
+                ScriptManager.RegisterClientScriptBlock(this, GetType(), "alert", "blnStartup=true;msgProcess='" + HttpUtility.JavaScriptStringEncode(strMsg) + "'", true);
             }
             catch (Exception ex)
             {
