@@ -92,13 +92,13 @@ namespace EvlaVia.Tests
 
         /// <summary>A request as CreateSignRequest saves it (JalraVex's SignRequestMaster calls this procedure): one
         /// recipient, one file.</summary>
-        void AddRequest(string token, string subtoken, bool password, string expiry, int recipientStatus)
+        void AddRequest(string token, string subtoken, bool password, string expiry, int recipientStatus, string file = "offer.txt")
         {
             Sql("DECLARE @D DATETIME = " + (expiry ?? "NULL") + "; EXEC SIGNREQUEST_CREATENEWSIGNREQUEST @TOKENID = '" + token + "', @USERID = 'UR0001', @REQPSWD = " + (password ? 1 : 0) +
                 ", @PASSWORD = " + (password ? "'stored-cipher'" : "NULL") + ", @EXPIRY = " + (expiry == null ? "0" : "1") + ", @EXPIRYDATE = @D" +
                 ", @NOTIFY = '', @MESSAGE = 'Please sign the lease.', @CREATEDDATE = NULL, @STATUS = 0, @RECIPIENT_SUBTOKENID = '" + subtoken +
                 "', @RECIPIENT_ORDER = '0', @RECIPIENT_EMAIL = N'erin@example.org', @RECIPIENT_NAME = N'Erin Signer', @RECIPIENT_STATUS = '" + recipientStatus +
-                "', @FILEINFO_FILEID = 'FL00000001', @FILENAME_PATH = N'offer.txt', @SIGNINFO_FIELDTYPE = NULL, @SIGNINFO_SIGNLOCATION = NULL, @SIGNINFO_SIGNSIZE = NULL," +
+                "', @FILEINFO_FILEID = 'FL00000001', @FILENAME_PATH = N'" + file + "', @SIGNINFO_FIELDTYPE = NULL, @SIGNINFO_SIGNLOCATION = NULL, @SIGNINFO_SIGNSIZE = NULL," +
                 " @SIGNINFO_SUBTOKENID = NULL, @SIGNINFO_FILEIDS = NULL, @SIGNINFO_PAGENUM = NULL");
         }
 
@@ -122,6 +122,14 @@ namespace EvlaVia.Tests
                 System.Text.Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Result;
             Assert.Contains("offer.txt", files);
             Assert.Contains("FL00000001", files);
+        }
+
+        [Fact]
+        public void TheSignerSeesAFileNameWithAngleBracketsAsItIsWritten()
+        {
+            AddRequest("G1TOKEN0000000000000000009461002", "G1SUB00000000000000000009461002", false, null, 1, "Lease <draft>.pdf");
+            string form = Client(new CookieContainer()).GetStringAsync(site.Url + "SignRequest/WebForm1.aspx?tokenid=G1TOKEN0000000000000000009461002&subtokenid=G1SUB00000000000000000009461002").Result;
+            Assert.Contains("<li>Lease &lt;draft&gt;.pdf</li>", form);
         }
 
         [Fact]
