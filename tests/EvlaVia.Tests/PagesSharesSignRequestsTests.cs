@@ -133,6 +133,17 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void AfterAWrongSigningPasswordTheFileNameWithAngleBracketsIsStillShownAsWritten()
+        {
+            AddRequest("G1TOKEN0000000000000000009461003", "G1SUB00000000000000000009461003", true, null, 1, "Lease <draft>.pdf");
+            var signer = Client(new CookieContainer());
+            const string page = "SignRequest/WebForm1.aspx?tokenid=G1TOKEN0000000000000000009461003&subtokenid=G1SUB00000000000000000009461003";
+            string refused = Post(signer, page, signer.GetStringAsync(site.Url + page).Result, new Dictionary<string, string> { { "__EVENTARGUMENT", "LOGIN♠Mozilla" }, { "ASPxTextBox1", "guess" } });
+            Assert.Contains("alert('Invalid password!')", refused);
+            Assert.Contains("<li>Lease &lt;draft&gt;.pdf</li>", refused);
+        }
+
+        [Fact]
         public void TheSigningPageRefusesAWrongPasswordAndSendsExpiredSignedAndIncompleteLinksOn()
         {
             AddRequest("SIGNTOKEN0000000000000000000002", "SIGNSUB00000000000000000000002", true, null, 1);
