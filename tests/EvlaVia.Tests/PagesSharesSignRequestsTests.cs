@@ -252,6 +252,23 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void AStrangerDownloadsASharedFileWhoseNameHasAnApostrophe()
+        {
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL09461001', 'O''Brien deed.txt', 'Deed', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x64656564, 'N')");
+            LoginToExplorer();
+            string token = Share("FL09461001", new Dictionary<string, string>());
+            var stranger = Client(new CookieContainer());
+            string page = "SharedLink.aspx?TokenID=" + token;
+            string selected = Post(stranger, page, stranger.GetStringAsync(site.Url + page).Result, new Dictionary<string, string> { { "__EVENTTARGET", "GrdMain" }, { "__EVENTARGUMENT", "SELECT|0" } });
+            // the script's string literal, as the browser reads it
+            Match literal = Regex.Match(Post(stranger, page, selected, new Dictionary<string, string> { { "__EVENTARGUMENT", "DownloadSingleFile" } }), "DownloadZip\\('((?:[^'\\\\]|\\\\.)*)'\\);");
+            Assert.True(literal.Success);
+            string path = Regex.Unescape(literal.Groups[1].Value);
+            Assert.EndsWith("/O'Brien deed.txt", path);
+            Assert.Equal("deed", stranger.GetStringAsync(site.Url + "DownloadFile.aspx?FLID=-1&EVENT=" + WebUtility.UrlEncode(path)).Result);
+        }
+
+        [Fact]
         public void AStrangerOpensAShareLinkWithItsPasswordAndTheDownloadIsRecorded()
         {
             Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00000906', 'notice.txt', 'Notice', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x6e6f7465, 'N')");
