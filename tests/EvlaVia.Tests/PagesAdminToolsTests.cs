@@ -69,6 +69,26 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void ApplyingTheMailServerWithThePasswordBoxLeftEmptyKeepsTheStoredPassword()
+        {
+            Login();
+            var settings = new Dictionary<string, string> {
+                { "__EVENTARGUMENT", "btnSaveSMTPclick" }, { "txtSenderName", "Vault" }, { "txtSender", "vault@example.org" },
+                { "txtSMTPName", "127.0.0.1" }, { "txtPortNo", "2525" }, { "txtDisplayName", "Vault" }, { "txtSMTPUserName", "vault" }, { "txtSMTPPwd", "Relay#Pass9" } };
+            try
+            {
+                Post("EmailConfiguaration.aspx", http.GetStringAsync(site.Url + "EmailConfiguaration.aspx").Result, settings);
+                object stored = Sql("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME = 'SMTPPWD'");
+                // the page opened again and only the port changed: the browser's password box comes back empty
+                settings["txtPortNo"] = "2526"; settings["txtSMTPPwd"] = "";
+                Assert.Contains("The e-mail settings have been saved.", Post("EmailConfiguaration.aspx", http.GetStringAsync(site.Url + "EmailConfiguaration.aspx").Result, settings));
+                Assert.Equal("2526", Sql("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME = 'SMTPPORTNO'"));
+                Assert.Equal(stored, Sql("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME = 'SMTPPWD'"));
+            }
+            finally { Sql("UPDATE SERVERSETTINGS SET TAGVAL = '' WHERE TAGNAME IN ('SMTPHOST', 'SMTPPWD')"); }
+        }
+
+        [Fact]
         public void RecipientsTypedWithACommaAndASpaceAreSavedWithTheAlertFlags()
         {
             Login();
