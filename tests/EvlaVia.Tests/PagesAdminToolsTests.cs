@@ -69,6 +69,24 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void TheMailServersPasswordIsNotSentToTheBrowser()
+        {
+            Login();
+            try
+            {
+                Post("EmailConfiguaration.aspx", http.GetStringAsync(site.Url + "EmailConfiguaration.aspx").Result, new Dictionary<string, string> {
+                    { "__EVENTARGUMENT", "btnSaveSMTPclick" }, { "txtSenderName", "Vault" }, { "txtSender", "vault@example.org" },
+                    { "txtSMTPName", "127.0.0.1" }, { "txtPortNo", "2525" }, { "txtDisplayName", "Vault" }, { "txtSMTPUserName", "vault" }, { "txtSMTPPwd", "Relay#Pass9" } });
+                string page = http.GetStringAsync(site.Url + "EmailConfiguaration.aspx").Result;
+                string state = System.Text.Encoding.UTF8.GetString(System.Convert.FromBase64String(Field(page, "__VIEWSTATE")));
+                Assert.Contains("vault@example.org", state);   // the page's state holds the settings shown, not the password
+                Assert.DoesNotContain("Relay#Pass9", state);
+                Assert.DoesNotContain("Relay#Pass9", page);
+            }
+            finally { Sql("UPDATE SERVERSETTINGS SET TAGVAL = '' WHERE TAGNAME IN ('SMTPHOST', 'SMTPPWD')"); }
+        }
+
+        [Fact]
         public void ApplyingTheMailServerWithThePasswordBoxLeftEmptyKeepsTheStoredPassword()
         {
             Login();
