@@ -22,6 +22,7 @@ Public Class frmAddDigCert
     Private strcompname As String = ""
     Friend validtill As Integer = 0
     Friend blnCertSaved As Boolean = False
+    Private blnCAKeyWritten As Boolean = False
     Private crtno As String = ""
     Private crtexpiry As Date = Nothing
     Private strEUconfig As String
@@ -39,6 +40,8 @@ Public Class frmAddDigCert
                     connWait.Close()
                     connWait.Dispose()
                 End If
+                ' A cancelled or failed issuance removes the CA key and its own files, as a saved one does.
+                If blnCAKeyWritten Then CLEANUP()
             End If
         Catch ex As Exception
             WriteLogError(LogLocation.Server, ex)
@@ -89,11 +92,13 @@ Public Class frmAddDigCert
 
             Dim DTCC As DataTable
             ' The CA is the active certificate row of user UR0000. Its key and certificate are
-            ' written to DVCERTS because every OpenSSL step reads them from there. With no such
-            ' row, Rows(0) throws, the error is logged and the form still counts as loaded.
+            ' written to DVCERTS because every OpenSSL step reads them from there, and removed when
+            ' the form closes. With no such row, Rows(0) throws, the error is logged and the form
+            ' still counts as loaded.
             DTCC = objDB.cmdDataTable("SELECT CRID, USERID,CRTNO, CRTFILE,PFXFILE,PASSWORD,EXPIRY,COMMONNAME,EMAIL_ADD,DOTKEY FROM CERTIFICATES WHERE USERID='UR0000' AND STATUS=0 ")
             Dim bytDatakey As Byte() = DTCC.Rows(0)("DOTKEY")
             System.IO.File.WriteAllBytes(Application.StartupPath & "\DVCERTS\CoCA.key", bytDatakey)
+            blnCAKeyWritten = True
 
             Dim bytData As Byte() = DTCC.Rows(0)("CRTFILE")
             System.IO.File.WriteAllBytes(Application.StartupPath & "\DVCERTS\CoCA.crt", bytData)
