@@ -367,6 +367,34 @@ Public Class EditorsJobsExportTests
         f.Dispose()
     End Sub
 
+    ' The dialog writes the company CA's key beside the program for openssl; cancelled, it leaves no key there.
+    <Fact>
+    Public Sub ACancelledNewCertificateLeavesNoCAKeyInTheProgramFolder()
+        ' Beside the program (Application.StartupPath) is here the test host's folder: DVCERTS is made there for the run.
+        Dim certs As String = Path.Combine(Application.StartupPath, "DVCERTS")
+        Dim own As Boolean = Not Directory.Exists(certs)
+        If own Then Directory.CreateDirectory(certs)
+        SqlServerFixture.Scalar("DELETE FROM CERTIFICATES WHERE CRID='CR9464001'; INSERT INTO CERTIFICATES (CRID,USERID,CRTNO,CRTFILE,COMMONNAME,DOTKEY,STATUS) VALUES ('CR9464001','UR0000','9464001',@p0,'Company DS CA',@p1,0)",
+                                File.ReadAllBytes(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DVCERTS", "ca.crt")), Text.Encoding.ASCII.GetBytes("company key"))
+        Try
+            Dim f As frmServer = Open("frmServer_trvLeft_Node42")
+            Dim written As Boolean
+            Using b As New Boxes
+                b.On(Of frmAddDigCert)(Sub(d)
+                                           written = File.Exists(Path.Combine(certs, "CoCA.key"))
+                                           Click(d, "btncancel")
+                                       End Sub)
+                Click(f, "btnnewcertificate")
+            End Using
+            f.Dispose()
+            Assert.True(written)
+            Assert.False(File.Exists(Path.Combine(certs, "CoCA.key")))
+        Finally
+            SqlServerFixture.Scalar("DELETE FROM CERTIFICATES WHERE CRID='CR9464001'")
+            If own Then Directory.Delete(certs, True)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub FailedEmailsBeforeTheChosenDayArePurged()
         SqlServerFixture.Scalar("DELETE FROM EMAILALERTQUEUE; INSERT INTO EMAILALERTQUEUE (SRDATETIME,EMAILTO,EMAILSUBJECT,SENDSTATUS) VALUES ('2026-01-05','a@corp.example','Old','FAIL'),('2026-03-05','b@corp.example','New','FAIL'),('2026-01-05','c@corp.example','Waiting','PENDING')")
