@@ -128,6 +128,9 @@ Public Class frmDBChange
 
         Try
             If ledatabase.EditValue.ToString.Trim = "" Then Exit Function
+            ' True only once the database picked last has both tables; btnOk_Click calls
+            ' chkEmpty_DB again only while this is False.
+            blnGotoDBempyfuncion = False
 
             connectionString = GetSQLConnectionStringBuilder(txtInstanceName.Text.Trim, txtDBUser.Text.Trim, txtpwd.Text.Trim, ledatabase.EditValue.ToString.Trim, "True", "True", Nothing, Nothing, Nothing)
             cn = New SqlConnection(connectionString)
@@ -142,9 +145,6 @@ Public Class frmDBChange
                 chkEmpty_DB = False
                 Exit Function
             End Try
-            ' Set as soon as the connection opens; btnOk_Click calls chkEmpty_DB again only while
-            ' this is False.
-            blnGotoDBempyfuncion = True
             If cn.State = ConnectionState.Open Then
 
                 cmd = New SqlCommand("SELECT * FROM DBO.SYSOBJECTS WHERE XTYPE = 'U' AND (NAME='CONTAINER' OR NAME='FOLDERSTRUCTURE')")
@@ -160,6 +160,7 @@ Public Class frmDBChange
                     Exit Function
                 End If
 
+                blnGotoDBempyfuncion = True
                 chkEmpty_DB = True
             End If
 
