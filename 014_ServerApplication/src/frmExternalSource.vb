@@ -568,12 +568,13 @@ Public Class frmExternalSource
 	End Function
 
 	''' <summary>
-	''' The linked server is dropped on every close, including after Save, so it exists only while
-	''' the dialog is open. Failures are logged inside deleteLinkedServer.
+	''' The linked server is dropped on close only when no saved property uses it, as the test drops
+	''' a renamed one, so a server that saved properties share stays. Failures are logged inside
+	''' deleteLinkedServer.
 	''' </summary>
 	Private Sub frmExternalSource_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
 		Try
-			deleteLinkedServer(serverName)
+			If CInt(ParamTable("SELECT COUNT(*) FROM EXTERNAL_PROPERTIES WHERE LINKSERVER=@P0", serverName).Rows(0)(0)) = 0 Then deleteLinkedServer(serverName)
 		Catch ex As Exception
 			WriteLogServer(ex.ToString)
 			If show_error Then MessageBox.Show(ex.ToString())
