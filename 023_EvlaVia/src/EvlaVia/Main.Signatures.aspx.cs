@@ -376,6 +376,8 @@ namespace EvlaVia
                 string strclntuser = userid;
                 if(userid=="000000")
                     strclntuser = clsAppSetting.ApplicationSetting.UserID;
+                else if (userid != EvlaVia.Classes.clsSignRequest.SenderOf(tokenid))
+                    return false;   // another user only as the sender of the request signed (clsSignRequest's outside signer)
                 for (int i = 1; i < param.Length; i++)
                 {
                     Signature_Data sts = new Signature_Data();

@@ -156,7 +156,7 @@ namespace EvlaVia.Classes
             return Main.SaveSignaturetoDB(string.Join("♠", param), images);
         }
 
-        static string SenderOf(string token)
+        internal static string SenderOf(string token)
         {
             var m = Common.Query("SELECT M.USERID FROM SIGNREQUEST_MASTER M LEFT OUTER JOIN SIGNREQUEST_RECIPIENTS R ON R.TOKENID = M.TOKENID WHERE M.TOKENID = @p0 OR R.SUBTOKENID = @p0", token);
             return m.Rows.Count == 0 ? "" : Convert.ToString(m.Rows[0][0]);
