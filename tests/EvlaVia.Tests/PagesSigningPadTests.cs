@@ -88,6 +88,20 @@ namespace EvlaVia.Tests
             Assert.Equal(Sql("SELECT DATALENGTH(DOCUMENT) FROM CONTAINER WHERE FILEID = 'FL00000941'").ToString(), http.GetByteArrayAsync(site.Url + path).Result.Length.ToString());
         }
 
+        [Fact]
+        public void TheExplorersSigningSignsAsTheSessionsUserAndNotAsAnotherUserTheCallNames()
+        {
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG, CHECKOUTFLG, CHECKOUTBY) VALUES ('FL09462040', 'g2offer.pdf', 'FD00000001', GETDATE(), GETDATE(), 'UR0002', 310, 1, 1, 0x255044462D312E340A312030206F626A0A3C3C2F547970652F436174616C6F672F50616765732032203020523E3E0A656E646F626A0A322030206F626A0A3C3C2F547970652F50616765732F4B6964735B33203020525D2F436F756E7420313E3E0A656E646F626A0A332030206F626A0A3C3C2F547970652F506167652F506172656E742032203020522F4D65646961426F785B30203020363132203739325D3E3E0A656E646F626A0A787265660A3020340A303030303030303030302036353533352066200A30303030303030303039203030303030206E200A30303030303030303534203030303030206E200A30303030303030313035203030303030206E200A747261696C65720A3C3C2F53697A6520342F526F6F742031203020523E3E0A7374617274787265660A3137300A2525454F460A, 'N', 1, 'UR0002')");
+            Certificate(Sql, "UR0001", "CR09462040");
+            var clerk = Session("CLERK");
+            string png = "data:image/png;base64,iVBORw0KGgoAAAANSUhEUgAAAAEAAAABCAYAAAAfFcSJAAAADUlEQVR42mNk+M9QDwADhgGAWjR9awAAAABJRU5ErkJggg==";
+            // CLERK, who checked the PDF out, signs it from his explorer naming ADMIN (UR0001), whose certificate there is: nothing is signed
+            string answer = clerk.PostAsync(site.Url + "Main.aspx/ExecuteSignature", new StringContent("{\"SID\":\"|f0,100,700,120,40,1,Sign,0,\",\"images\":\"|" + png +
+                "\",\"fid\":\"FL09462040\",\"userid\":\"UR0001\",\"tokenid\":\"-1\"}", Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Result;
+            Assert.Equal("{\"d\":false}", answer);
+            Assert.Equal("1", Sql("SELECT VERSIONS FROM CONTAINER WHERE FILEID = 'FL09462040'").ToString());
+        }
+
         /// <summary>The authenticator app's code for the secret (RFC 6238: 30-second steps, six digits).</summary>
         static string Totp(string secret, System.DateTime at)
         {
