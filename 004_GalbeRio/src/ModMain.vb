@@ -684,6 +684,27 @@ Public Module ModMain
             WriteLogError(LogLocation.Client, ex)
         End Try
     End Function
+
+    ''' <summary>A public share's password as SHARELINK keeps it: "PBKDF2$", a random salt and the password's salted hash (base64).</summary>
+    Public Function HashSharePassword(ByVal password As String) As String
+        Dim salt(15) As Byte
+        Using rng As RandomNumberGenerator = RandomNumberGenerator.Create()
+            rng.GetBytes(salt)
+        End Using
+        Using kdf As New Rfc2898DeriveBytes(password, salt, 10000)
+            Return "PBKDF2$" & Convert.ToBase64String(salt) & "$" & Convert.ToBase64String(kdf.GetBytes(32))
+        End Using
+    End Function
+
+    ''' <summary>Whether the typed text is a public share's password as SHARELINK keeps it: salted (HashSharePassword), or as
+    ''' typed (a link saved before).</summary>
+    Public Function IsSharePassword(ByVal typed As String, ByVal stored As String) As Boolean
+        Dim part() As String = If(stored, "").Split("$"c)
+        If part.Length <> 3 OrElse part(0) <> "PBKDF2" Then Return typed = stored
+        Using kdf As New Rfc2898DeriveBytes(typed, Convert.FromBase64String(part(1)), 10000)
+            Return Convert.ToBase64String(kdf.GetBytes(32)) = part(2)
+        End Using
+    End Function
     Public Function DecryptStringWeb(ByVal cipherText As String, Optional ByVal IVval As String = "") As String
         Try
             Dim passphrase As String = "hGyPC+2j6dwecxdnblqSeDv5J6bccy9KKNyB0DL3O3Q="

@@ -77,7 +77,7 @@ namespace EvlaVia
             {
                 id = Request.QueryString["TokenID"];
 
-                bool right = txtPwd.Text == (Session["PWD" + id] as string);
+                bool right = GalbeRio.ModMain.IsSharePassword(txtPwd.Text, Session["PWD" + id] as string);
                 if (right)
                 {
                     Session["@@" + id] = "Y";

@@ -159,7 +159,7 @@ namespace EvlaVia
                     arrSize.Add(1);
 
                     arrParam.Add("PWD");
-                    arrValue.Add(txtPwd.Text.ToString());
+                    arrValue.Add(GalbeRio.ModMain.HashSharePassword(txtPwd.Text.ToString()));
                     arrDBType.Add(System.Data.SqlDbType.NVarChar);
                     arrSize.Add(150);
 
@@ -200,7 +200,7 @@ namespace EvlaVia
                     arrSize.Add(1);
 
                     arrParam.Add("PWD");
-                    arrValue.Add(chkPassword.Checked == true ? txtPwd.Text.ToString() : (object)DBNull.Value);
+                    arrValue.Add(chkPassword.Checked == true ? GalbeRio.ModMain.HashSharePassword(txtPwd.Text.ToString()) : (object)DBNull.Value);
                     arrDBType.Add(System.Data.SqlDbType.NVarChar);
                     arrSize.Add(150);
 
