@@ -306,6 +306,32 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void APublicLinksPasswordIsStoredSaltedAndItsPromptTakesItAsALinkSavedAsTypedDoes()
+        {
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL09462029', 'g2lease.txt', 'G2 lease', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x6C65617365, 'N')");
+            LoginToExplorer();
+            string token = Share("FL09462029", new Dictionary<string, string> { { "chkPassword", "chkPassword" }, { "txtPwd", "G2Secret#29" }, { "txtConfPwd", "G2Secret#29" } });
+            string stored = Sql("SELECT PWD FROM SHARELINK WHERE TOKENID = '" + token + "'").ToString();
+            Assert.DoesNotContain("G2Secret#29", stored);
+            // a second link with the same password gets another salt
+            Sql("DELETE FROM SHARELINK WHERE TOKENID = '" + token + "'");
+            string again = Share("FL09462029", new Dictionary<string, string> { { "chkPassword", "chkPassword" }, { "txtPwd", "G2Secret#29" }, { "txtConfPwd", "G2Secret#29" } });
+            Assert.NotEqual(stored, Sql("SELECT PWD FROM SHARELINK WHERE TOKENID = '" + again + "'").ToString());
+            var stranger = Client(new CookieContainer());
+            string accepted(string tokenId, string typed)
+            {
+                string page = "Password.aspx?TokenID=" + tokenId;
+                return Post(stranger, page, stranger.GetStringAsync(site.Url + page).Result, new Dictionary<string, string> { { "txtPwd", typed }, { "Button1", "OK" } });
+            }
+            Assert.DoesNotContain("parent.passwordAccepted();", accepted(again, "G2Secret#30"));
+            Assert.Contains("parent.passwordAccepted();", accepted(again, "G2Secret#29"));
+            // a link whose password is kept as typed (saved before, or by the web site manager) still opens with it
+            Sql("INSERT INTO SHARELINK (TOKENID, FFID, USERID, SETPWD, PWD) VALUES ('G2plaintoken9462029', 'FL09462029', 'UR0001', 1, 'G2Plain#29')");
+            Assert.DoesNotContain("parent.passwordAccepted();", accepted("G2plaintoken9462029", "G2Plain#30"));
+            Assert.Contains("parent.passwordAccepted();", accepted("G2plaintoken9462029", "G2Plain#29"));
+        }
+
+        [Fact]
         public void APublicLinkListsNothingOnShowGridBeforeItsPasswordOrPastItsExpiry()
         {
             Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00144006', 'g1terms.txt', 'G1 terms', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x7465726D73, 'N')");
