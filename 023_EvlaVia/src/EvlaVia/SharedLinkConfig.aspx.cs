@@ -159,7 +159,8 @@ namespace EvlaVia
                     arrSize.Add(1);
 
                     arrParam.Add("PWD");
-                    arrValue.Add(GalbeRio.ModMain.HashSharePassword(txtPwd.Text.ToString()));
+                    // the password box opens disabled: left empty, the link keeps its password
+                    arrValue.Add(txtPwd.Text == "" ? Common.Query("SELECT PWD FROM SHARELINK WHERE TOKENID = @p0", ViewState["TOKENID"]).Rows[0]["PWD"] : GalbeRio.ModMain.HashSharePassword(txtPwd.Text.ToString()));
                     arrDBType.Add(System.Data.SqlDbType.NVarChar);
                     arrSize.Add(150);
 
