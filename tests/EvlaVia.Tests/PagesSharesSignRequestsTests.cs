@@ -332,6 +332,24 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void APublicLinkEditedForItsExpiryKeepsItsPassword()
+        {
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL09462030', 'g2deed.txt', 'G2 deed', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 4, 1, 1, 0x64656564, 'N')");
+            LoginToExplorer();
+            string token = Share("FL09462030", new Dictionary<string, string> { { "chkPassword", "chkPassword" }, { "txtPwd", "G2Secret#31" }, { "txtConfPwd", "G2Secret#31" } });
+            // the row's Public link opens the link to edit: its password boxes disabled (not posted), an expiry ticked, Share
+            string edit = "SharedLinkConfig.aspx?MODE=E&FFID=FL09462030&TOKENID=" + token + "&NAMEPATH=Contracts";
+            string form = http.GetStringAsync(site.Url + edit).Result;
+            Assert.Contains("window.parent.closePublicLink(false);", Post(http, edit, form, new Dictionary<string, string> { { "__EVENTARGUMENT", "SHARE" }, { "chkPassword", "chkPassword" },
+                { "chkExpiry", "chkExpiry" }, { "dtExp", System.DateTime.Today.AddDays(5).ToString("yyyy-MM-dd") } }));
+            Assert.NotEqual(System.DBNull.Value, Sql("SELECT EXPIREDT FROM SHARELINK WHERE TOKENID = '" + token + "'"));
+            var stranger = Client(new CookieContainer());
+            string page = "Password.aspx?TokenID=" + token, prompt = stranger.GetStringAsync(site.Url + page).Result;
+            Assert.DoesNotContain("parent.passwordAccepted();", Post(stranger, page, prompt, new Dictionary<string, string> { { "txtPwd", "" }, { "Button1", "OK" } }));
+            Assert.Contains("parent.passwordAccepted();", Post(stranger, page, prompt, new Dictionary<string, string> { { "txtPwd", "G2Secret#31" }, { "Button1", "OK" } }));
+        }
+
+        [Fact]
         public void APublicLinkListsNothingOnShowGridBeforeItsPasswordOrPastItsExpiry()
         {
             Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00144006', 'g1terms.txt', 'G1 terms', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x7465726D73, 'N')");
