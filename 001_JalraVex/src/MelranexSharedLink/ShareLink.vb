@@ -15,6 +15,7 @@ Namespace MelranexSharedLink
 #Region "Properties"
 
         Private _WATERMARKids As String
+        Private _storedPASSWORD As String   ' PASSWORD as GetSharedLinkDetails read it (encrypted)
 
         Public Property COMMENTS As String Implements IShareLink.COMMENTS
         Public Property CREATIONDATE As Date Implements IShareLink.CREATIONDATE
@@ -117,8 +118,10 @@ Namespace MelranexSharedLink
                     DISABLEDOWNLOAD = tblSharedDetails.Rows(0)("DISABLEDOWNLOAD")
                     EXPIRY = tblSharedDetails.Rows(0)("EXPIRY")
                     ' This is the value as stored. SaveSharedLink writes a non-empty password
-                    ' through EncryptString, and nothing in this class decrypts it.
+                    ' through EncryptString (this one, while unchanged, as it is), and nothing in
+                    ' this class decrypts it.
                     PASSWORD = tblSharedDetails.Rows(0)("PASSWORD").ToString()
+                    _storedPASSWORD = PASSWORD
                     ' A DBNull date becomes an empty Date?, so EXPIRYDATE.HasValue is False and
                     ' SaveSharedLink sends NULL back.
                     EXPIRYDATE = IIf(IsDBNull(tblSharedDetails.Rows(0)("EXPIRYDATE")), Nothing, tblSharedDetails.Rows(0)("EXPIRYDATE"))
@@ -214,6 +217,9 @@ Namespace MelranexSharedLink
                 ' Nothing. Both cases send NULL.
                 If (objSharedLink.PASSWORD Is Nothing Or objSharedLink.PASSWORD = "") Then
                     arrValue.Add(DBNull.Value)
+                ElseIf objSharedLink.PASSWORD = objSharedLink._storedPASSWORD Then
+                    ' read by token and not changed since: encrypted already
+                    arrValue.Add(objSharedLink.PASSWORD)
                 Else
                     ' The 150 length applies to the encrypted text, not to the password as typed.
                     arrValue.Add(EncryptString(objSharedLink.PASSWORD, "1m22vvv5")) ' added encrypted string on 7 Dec 2023 DV-574
