@@ -20,6 +20,24 @@ Public Class BusinessLayerTests
     End Sub
 
     <Fact>
+    Public Sub ShareLinkReadByItsTokenAndSavedAgainKeepsItsPassword()
+        Dim s As New MelranexSharedLink.ShareLink With {.TOKENID = "TOKSHARE9462042", .USERID = "UR0002", .SUBJECT = "Deeds",
+            .DOCUMENTID = "FL00000001", .RECIPIENTS = "a@b.com", .WATERMARKID = "", .REQUIREPASSWORD = True, .PASSWORD = "deed-secret"}
+        Assert.True(s.SaveSharedLink(SharedSaveMode.Insert, s))
+        ' read by its token and saved with its subject changed only
+        Dim r As New MelranexSharedLink.ShareLink("TOKSHARE9462042")
+        r.SUBJECT = "Deeds 2"
+        Assert.True(r.SaveSharedLink(SharedSaveMode.Update, r))
+        Dim again As New MelranexSharedLink.ShareLink("TOKSHARE9462042")
+        Assert.Equal("Deeds 2", again.SUBJECT)
+        Assert.Equal(GalbeRio.ModMain.EncryptString("deed-secret", "1m22vvv5"), again.PASSWORD)
+        ' a password typed anew is encrypted as before
+        again.PASSWORD = "new-secret"
+        Assert.True(again.SaveSharedLink(SharedSaveMode.Update, again))
+        Assert.Equal(GalbeRio.ModMain.EncryptString("new-secret", "1m22vvv5"), New MelranexSharedLink.ShareLink("TOKSHARE9462042").PASSWORD)
+    End Sub
+
+    <Fact>
     Public Sub RequestLinkSavedExpiredAndListed()
         Dim q As New MelranexRequestLink.RequestLink With {.TOKENID = "TOKREQ1", .CREATEDBY = "UR0001", .LOCATIONPATH = "\Bills",
             .DESTFOLDERID = "FD00000001", .TITLE = "Send invoices", .EMAILEDTO = "v@x.com", .REQUIREPASSWORD = True, .PASSWORD = "upload-secret"}
