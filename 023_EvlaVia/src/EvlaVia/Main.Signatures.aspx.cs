@@ -45,6 +45,10 @@ namespace EvlaVia
             string ret = "-1♠-1";
             string[] param = strparam.ToString().Split('♠');
             string user = param[param.Length - 1];
+            if (user != "000000")
+                user = EvlaVia.Classes.clsSignRequest.SenderOf(user);   // a sign request's token (clsSignRequest's outside signer): the request's sender
+            if (user == "")
+                return ret;
             Object[] arr = images.ToString().Split('♠');
             byte[] p;
             if (arr[0].ToString().Contains("png;"))

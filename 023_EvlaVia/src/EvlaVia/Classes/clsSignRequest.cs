@@ -146,13 +146,12 @@ namespace EvlaVia.Classes
         }
 
         /// <summary>The outside signer's drawn signature: handed on to the explorer's save under the request's sender
-        /// (the signer has no user of his own), whose ID ends the parameters as the explorer's page sends it.</summary>
+        /// (the signer has no user of his own), which the save takes from the request's token ending the parameters.</summary>
         public static string SaveSignaturetoDB(object strparam, object images)
         {
             string[] param = strparam.ToString().Split('♠');
             string sender = SenderOf(param[param.Length - 1]);
             if (sender == "") return "-1♠-1";
-            param[param.Length - 1] = sender;
             return Main.SaveSignaturetoDB(string.Join("♠", param), images);
         }
 
