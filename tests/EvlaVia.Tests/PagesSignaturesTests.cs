@@ -40,7 +40,7 @@ namespace EvlaVia.Tests
         public void AUsersSignatureIsSavedAndASigningIsShownInTheLog()
         {
             LoginToExplorer();
-            string body = "{\"strparam\":\"Ann Signer\u2660Acme\u2660Manager\u2660ann@example.org\u26600\u2660Arial\u266012\u2660\u2660AS\u2660\u2660UR0001\",\"images\":\"data:image/png;base64,AQID\u2660data:image/png;base64,BAUG\u2660AQID\u2660BAUG\"}";
+            string body = "{\"strparam\":\"Ann Signer\u2660Acme\u2660Manager\u2660ann@example.org\u26600\u2660Arial\u266012\u2660\u2660AS\u2660\u2660000000\",\"images\":\"data:image/png;base64,AQID\u2660data:image/png;base64,BAUG\u2660AQID\u2660BAUG\"}";
             string answer = http.PostAsync(site.Url + "Main.aspx/SaveSignaturetoDB", new StringContent(body, Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Result;
             Assert.Matches("SG\\d{8}\u2660SG\\d{8}", Regex.Unescape(answer));
             Assert.Equal("Ann Signer", Sql("SELECT NAME FROM SIGNATURE WHERE USERID = 'UR0001' AND USEDFOR = 'WEB_SIGN'"));
@@ -63,10 +63,11 @@ namespace EvlaVia.Tests
         [Fact]
         public void ASignatureSavedAgainWithItsIdsReplacesTheUsersSignature()
         {
-            LoginToExplorer();
-            string[] ids = SaveSignature("UR0002", "Carl Clerk", "", "").Split('\u2660');
+            Login("CLERK");   // UR0002, saving his own (the pad sends 000000)
+            Get("Main.aspx");
+            string[] ids = SaveSignature("000000", "Carl Clerk", "", "").Split('\u2660');
             Assert.Equal(2, ids.Length);
-            Assert.Equal(ids[0] + "\u2660" + ids[1], SaveSignature("UR0002", "Carl C. Clerk", ids[0], ids[1]));
+            Assert.Equal(ids[0] + "\u2660" + ids[1], SaveSignature("000000", "Carl C. Clerk", ids[0], ids[1]));
             Assert.Equal("2", Sql("SELECT COUNT(*) FROM SIGNATURE WHERE USERID = 'UR0002'").ToString());
             Assert.Equal("Carl C. Clerk", Sql("SELECT NAME FROM SIGNATURE WHERE SIGNID = '" + ids[0] + "'"));
         }
@@ -74,15 +75,38 @@ namespace EvlaVia.Tests
         [Fact]
         public void ADrawnJpegSignatureIsStoredAsAPngAndInitialsWithoutAnImageAreSavedToo()
         {
-            LoginToExplorer();
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, FULLNAME, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR0031', 'DANA', PASSWARD, 'Dana Drawn', '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            Login("DANA");   // UR0031, saving her own (the pad sends 000000)
+            Get("Main.aspx");
             string jpeg = "data:image/jpeg;base64,/9j/4AAQSkZJRgABAQEASABIAAD/2wBDAP//////////////////////////////////////////////////////////////////////////////////////wgALCAABAAEBAREA/8QAFBABAAAAAAAAAAAAAAAAAAAAAP/aAAgBAQABPxA=";
-            string body = "{\"strparam\":\"Dana Drawn\u2660Acme\u2660Clerk\u2660d@example.org\u26600\u2660Arial\u266012\u2660\u2660DD\u2660\u2660UR0031\",\"images\":\"" + jpeg + "\u2660\u2660AQID\u2660BAUG\"}";
+            string body = "{\"strparam\":\"Dana Drawn\u2660Acme\u2660Clerk\u2660d@example.org\u26600\u2660Arial\u266012\u2660\u2660DD\u2660\u2660000000\",\"images\":\"" + jpeg + "\u2660\u2660AQID\u2660BAUG\"}";
             string answer = http.PostAsync(site.Url + "Main.aspx/SaveSignaturetoDB", new StringContent(body, Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Result;
             Assert.Matches("SG\\d{8}\u2660SG\\d{8}", Regex.Unescape(answer));
             byte[] png = (byte[])Sql("SELECT IMAGEFILE FROM SIGNATURE WHERE USERID = 'UR0031' AND USEDFOR = 'WEB_SIGN'");
             Assert.Equal("89504E47", System.BitConverter.ToString(png, 0, 4).Replace("-", ""));   // a PNG alone, not the JPEG with a PNG after it
             Assert.Equal("Dana Drawn", Sql("SELECT SIGN_TEXT FROM SIGNATURE WHERE USERID = 'UR0031' AND USEDFOR = 'WEB_SIGN'"));
             Assert.Equal(System.DBNull.Value, Sql("SELECT IMAGEFILE FROM SIGNATURE WHERE USERID = 'UR0031' AND USEDFOR = 'WEB_INITIAL'"));
+        }
+
+        [Fact]
+        public void ASignatureIsSavedForTheSessionsUserOrARequestsSenderAndNotForAnotherUserTheCallNames()
+        {
+            Login("CLERK");
+            Get("Main.aspx");
+            // CLERK's call naming ADMIN (UR0001) saves nothing
+            Assert.Equal("", SaveSignature("UR0001", "G2 Forged", "", ""));
+            Assert.Equal("0", Sql("SELECT COUNT(*) FROM SIGNATURE WHERE NAME = 'G2 Forged'").ToString());
+            // the outside signer's save (SignRequest/WebForm1, the request's token last) is the sender's
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, DOCUMENT, FILEDELETEFLAG) VALUES ('FL09462045', 'g2terms.txt', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 1, 0x41, 'N')");
+            Sql("EXEC SIGNREQUEST_CREATENEWSIGNREQUEST @TOKENID = 'G2TOKEN9462045', @USERID = 'UR0001', @REQPSWD = 0, @PASSWORD = NULL, @EXPIRY = 0, @EXPIRYDATE = NULL," +
+                " @NOTIFY = '', @MESSAGE = '', @CREATEDDATE = NULL, @STATUS = 0, @RECIPIENT_SUBTOKENID = 'G2SUB9462045', @RECIPIENT_ORDER = '0'," +
+                " @RECIPIENT_EMAIL = N'olga@example.org', @RECIPIENT_NAME = N'Olga Outside', @RECIPIENT_STATUS = '1', @FILEINFO_FILEID = 'FL09462045', @FILENAME_PATH = N'g2terms.txt'," +
+                " @SIGNINFO_FIELDTYPE = N'Sign', @SIGNINFO_SIGNLOCATION = N'100,700', @SIGNINFO_SIGNSIZE = N'120,40', @SIGNINFO_SUBTOKENID = N'G2SUB9462045'," +
+                " @SIGNINFO_FILEIDS = N'FL09462045', @SIGNINFO_PAGENUM = N'1'");
+            string body = "{\"strparam\":\"G2 Outside\u2660Acme\u2660Clerk\u2660o@example.org\u26600\u2660Arial\u266012\u2660\u2660OO\u2660\u2660G2SUB9462045\",\"images\":\"data:image/png;base64,AQID\u2660data:image/png;base64,BAUG\u2660AQID\u2660BAUG\"}";
+            string answer = Client(new CookieContainer()).PostAsync(site.Url + "SignRequest/WebForm1.aspx/SaveSignaturetoDB", new StringContent(body, Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Result;
+            Assert.Matches("SG\\d{8}\u2660SG\\d{8}", Regex.Unescape(answer));
+            Assert.Equal("UR0001", Sql("SELECT USERID FROM SIGNATURE WHERE NAME = 'G2 Outside' AND USEDFOR = 'WEB_SIGN'"));
         }
 
         [Fact]
