@@ -331,6 +331,8 @@ namespace EvlaVia
                 string strUserID = userid;
                 if (userid == "000000")
                     strUserID = clsAppSetting.ApplicationSetting.UserID;
+                else if (userid != clsAppSetting.ApplicationSetting.UserID)
+                    return Resources.messages.A49;   // the signed-in user's own rights only
                 aDB.OpenConnection();
                 if (!Common.FileFolderRight(FileID, RIGHT.UNDOCHECKOUT, strUserID))
                 {
@@ -358,6 +360,8 @@ namespace EvlaVia
             string strUserID = userid;
             if(userid=="000000")
                 strUserID = clsAppSetting.ApplicationSetting.UserID;
+            else if (userid != clsAppSetting.ApplicationSetting.UserID)
+                return "Check out Failed.";   // undone as the signed-in user only
             string status = "";
             using (ClsCheckInOut Iscc = new ClsCheckInOut())
             {
