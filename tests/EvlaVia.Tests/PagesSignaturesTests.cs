@@ -118,6 +118,18 @@ namespace EvlaVia.Tests
             Assert.Equal("{\"d\":\"\"}", answer);
         }
 
+        [Fact]
+        public void AnUndoCheckOutOfASignedDocumentNamingAnotherUserIsRefused()
+        {
+            Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, DOCUMENT, FILEDELETEFLAG, CHECKOUTFLG, CHECKOUTBY) VALUES ('FL09462046', 'g2deed.pdf', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 1, 0x41, 'N', 1, 'UR0001')");
+            var clerk = Session("CLERK");
+            string call(string method, string json) => clerk.PostAsync(site.Url + "Main.aspx/" + method, new StringContent(json, Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Result;
+            // CLERK names ADMIN (UR0001), who checked the document out and may undo it
+            Assert.NotEqual("{\"d\":\"\"}", call("CheckRightsUndo_SignDoc", "{\"FileID\":\"FL09462046\",\"userid\":\"UR0001\"}"));
+            Assert.DoesNotContain("SUCCESS", call("UndoCheckOutFile_SignDoc", "{\"FileID\":\"FL09462046\",\"FileName\":\"g2deed.pdf\",\"userid\":\"UR0001\",\"tknid\":\"-1\"}"));
+            Assert.Equal("UR0001", Sql("SELECT CHECKOUTBY FROM CONTAINER WHERE FILEID = 'FL09462046'"));
+        }
+
         static int Rows(string html) { return Regex.Matches(html, "data-field=\"FILEFOLDERNAME\"").Count; }
 
         [Fact]
