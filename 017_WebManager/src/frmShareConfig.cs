@@ -50,6 +50,7 @@ namespace WebManager
                 {
                     chkPassword.Checked = dt.Rows[0]["SETPWD"] != DBNull.Value && Convert.ToBoolean(dt.Rows[0]["SETPWD"]);
                     txtPwd.Text = dt.Rows[0]["PWD"].ToString();
+                    txtPwd.Tag = txtPwd.Text;
                     chkExpiry.Checked = dt.Rows[0]["EXPIREDT"] != DBNull.Value;
                     dtExp.EditValue = chkExpiry.Checked ? dt.Rows[0]["EXPIREDT"] : DateTime.Today.AddDays(7);
                 }
@@ -62,7 +63,7 @@ namespace WebManager
             try
             {
                 ArrayList names = new ArrayList { "SETPWD", "PWD", "EXPIREDT", "TOKENID" };
-                ArrayList values = new ArrayList { chkPassword.Checked ? 1 : 0, txtPwd.Text, chkExpiry.Checked ? dtExp.EditValue : DBNull.Value, tokenId };
+                ArrayList values = new ArrayList { chkPassword.Checked ? 1 : 0, txtPwd.Text == txtPwd.Tag as string ? txtPwd.Text : GalbeRio.ModMain.HashSharePassword(txtPwd.Text), chkExpiry.Checked ? dtExp.EditValue : DBNull.Value, tokenId };
                 ArrayList types = new ArrayList { SqlDbType.Bit, SqlDbType.NVarChar, SqlDbType.DateTime, SqlDbType.Char };
                 ArrayList sizes = new ArrayList { 1, 150, 8, 25 };
                 Program.objDB.cmdExecuteNonQuery("UPDATE SHARELINK SET SETPWD=@SETPWD,PWD=@PWD,EXPIREDT=@EXPIREDT WHERE TOKENID=@TOKENID", names, values, types, sizes);
