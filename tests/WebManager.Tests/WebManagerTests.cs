@@ -186,6 +186,7 @@ namespace WebManager.Tests
                 R.Call(f, "getShares");
                 R.Call(f, "btnEdit_Click", f, EventArgs.Empty);
                 Assert.True((bool)fx.Scalar("SELECT SETPWD FROM SHARELINK WHERE TOKENID='TOKEN1'"));
+                Assert.StartsWith("PBKDF2$", (string)fx.Scalar("SELECT PWD FROM SHARELINK WHERE TOKENID='TOKEN1'"));
                 R.Call(f, "btnDelete_Click", f, EventArgs.Empty);
             }
             f.Close();
