@@ -10,11 +10,11 @@ Partial Public Module MainModule
 
     Public Tesseract_Dict As New Dictionary(Of String, String) From {
         {"ARABIC", "ara"}, {"BULGARIAN", "bul"}, {"CATALAN", "cat"}, {"CZECH", "ces"}, {"CHINESE-SIMPLIFIED", "chi_sim"},
-        {"CHINESE-TRADITIONAL", "chi_tra"}, {"CROATIAN", "hrv"}, {"DANISH", "dan"}, {"DUTCH", "nld"}, {"ENGLISH", "eng"},
+        {"CHINESE-TRADITIONAL", "chi_tra"}, {"CROATIAN", "hrv"}, {"DANISH", "dan"}, {"DANISH-FRAKTUR", "dan-frak"}, {"DUTCH", "nld"}, {"ENGLISH", "eng"},
         {"FRAKTUR", "deu_frak"}, {"FRENCH", "fra"}, {"GERMAN", "deu"}, {"GREEK", "ell"}, {"FINNISH", "fin"}, {"HEBREW", "heb"},
         {"HINDI", "hin"}, {"HUNGARIAN", "hun"}, {"INDONESIAN", "ind"}, {"ITALIAN", "ita"}, {"JAPANESE", "jpn"},
         {"KOREAN", "kor"}, {"LATVIAN", "lav"}, {"LITHUANIAN", "lit"}, {"NORWEGIAN", "nor"}, {"POLISH", "pol"},
-        {"PORTUGUESE", "por"}, {"ROMANIAN", "ron"}, {"RUSSIAN", "rus"}, {"SLOVAK", "slk"}, {"SLOVENIAN", "slv"},
+        {"PORTUGUESE", "por"}, {"ROMANIAN", "ron"}, {"RUSSIAN", "rus"}, {"SLOVAK", "slk"}, {"SLOVAK-FRAKTUR", "slk-frak"}, {"SLOVENIAN", "slv"},
         {"SPANISH", "spa"}, {"SERBIAN", "srp"}, {"SWEDISH", "swe"}, {"TAGALOG", "tgl"}, {"THAI", "tha"}, {"TURKISH", "tur"},
         {"UKRANIAN", "ukr"}, {"VIETNAMESE", "vie"}}
 End Module
