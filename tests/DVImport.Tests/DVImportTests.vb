@@ -508,4 +508,23 @@ Public Class DVImportTests
         Assert.False(turkish)
         Assert.True(vietnamese)
     End Sub
+
+    ' The Danish Fraktur button picked while its recognition data is not here (none is packaged): it asks for Danish
+    ' Fraktur's data, not plain Danish's, and the pick ends in the failed download's message with the toggle released.
+    <Fact>
+    Public Sub DanishFrakturWhoseDataIsNotHereEndsInTheFailedDownloadsMessage()
+        Dim a As String = NewFile("fraktur.txt", "gammel")
+        Dim pressed As Boolean = True, texts As List(Of String) = Nothing
+        Using bx As New Boxes(DialogResult.Yes)
+            bx.On(Of frmAddFileFolder)(Sub(f)
+                                           f.tbtnDanish_Frak.PerformClick()
+                                           pressed = f.tbtnDanish_Frak.Down
+                                           f.cmdCancel.PerformClick()
+                                       End Sub)
+            Call New clsIPC().MessageParse("SENDTODVSB?" & a)
+            texts = bx.Texts
+        End Using
+        Assert.Equal({Boxes.Msg("A338"), Boxes.Msg("A346")}, texts)
+        Assert.False(pressed)
+    End Sub
 End Class
