@@ -850,7 +850,7 @@ namespace EvlaVia
                         //  "Checkin"
                         if (Convert.ToBoolean(container.Rows[i]["CHECKOUTFLG"]) == true)
                         {
-                            CheckIn(container.Rows[i]["FILEID"].ToString(), FileFolderName, FileSize, FilePageCount, VersionNotes, blnSubFolder, blnCreateVersion, blnKeepCheckoutFile, UserID, Notes, SectionID, Convert.ToInt32(FlagID), WFID, NotifyOwner, NotifyUser, NotifyUserList, false, container.Rows[i]["FILENAME"].ToString(), VersionSaveAs.KeepOriginal);
+                            CheckIn(container.Rows[i]["FILEID"].ToString(), container.Rows[i]["FILENAME"].ToString(), container.Rows[i]["FILESIZE"].ToString(), Convert.ToInt32(container.Rows[i]["PAGECOUNT"] == DBNull.Value ? 0 : container.Rows[i]["PAGECOUNT"]), VersionNotes, blnSubFolder, blnCreateVersion, blnKeepCheckoutFile, UserID, Notes, SectionID, Convert.ToInt32(FlagID), WFID, NotifyOwner, NotifyUser, NotifyUserList, false, container.Rows[i]["FILENAME"].ToString(), VersionSaveAs.KeepOriginal);
                         }
                     }
                 }
