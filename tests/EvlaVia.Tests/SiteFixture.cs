@@ -44,6 +44,7 @@ namespace EvlaVia.Tests
             // the test hook that hands out REST API tokens (tests/EvlaVia.Tests/site/ApiToken.ashx)
             File.Copy(Path.Combine(root, "tests", "EvlaVia.Tests", "site", "ApiToken.ashx"), Path.Combine(site, "ApiToken.ashx"), true);
             File.Copy(Path.Combine(root, "tests", "EvlaVia.Tests", "site", "AnalyticsTool.ashx"), Path.Combine(site, "AnalyticsTool.ashx"), true);   // and the one that sets ShowAnalyticsTool
+            File.Copy(Path.Combine(root, "tests", "EvlaVia.Tests", "site", "FolderCheckInOut.ashx"), Path.Combine(site, "FolderCheckInOut.ashx"), true);   // and the one that checks a folder out and in
         }
 
         /// <summary>Runs SQL on the site's database (its SQL Server stand-in); the first value of the answer.</summary>
