@@ -262,21 +262,22 @@ namespace EvlaVia
                     if (!String.IsNullOrEmpty(strDivide) & strDivide != Resources.Resource.FolderSearch_title)
                     {
                         // Checkstring returning true means the text holds a character that is
-                        // invalid in folder names, so nothing is searched.
-                        if (Common.Checkstring(ref strDivide, @"/\:?|<>" + "\""))
+                        // invalid in folder names (other than the wildcards * and ?), so nothing
+                        // is searched.
+                        if (Common.Checkstring(ref strDivide, @"/\:|<>" + "\""))
                             return;
 
                         // Wildcard translation for the LIKE pattern: "*.*" becomes "%", "rep*"
-                        // becomes "rep%", and plain "rep" becomes "%rep%". Each "?" then becomes
-                        // "_".
+                        // becomes "rep%", and plain "rep" becomes "%rep%". The LIKE characters
+                        // typed are escaped, then each "?" becomes "_".
                         if (strDivide == "*.*")
                             strsearchtxt = "%";
                         else if (strDivide.Contains("*"))
                             strsearchtxt = strDivide.Replace("*", "%");
                         else
                             strsearchtxt = "%" + strDivide + "%";
-                        strsearchtxt = strsearchtxt.Replace("?", "_");
                         ReplaceSpecialSQLCharacters(ref strsearchtxt);
+                        strsearchtxt = strsearchtxt.Replace("?", "_");
                         FolderSrchTree(strsearchtxt);
                     }
                 }
