@@ -381,8 +381,8 @@ namespace EvlaVia
                                 {
 
                                     // For the first USERGROUP row tempval holds the user's full
-                                    // name or group name, not the ID; later rows append cmb.Value,
-                                    // the ID.
+                                    // name or group name for the display text, then the ID, as
+                                    // later rows append cmb.Value, the ID.
                                     if (Convert.ToString(cmb.Value).StartsWith("UR"))
                                     {
                                         tempval = objLookupDB.cmdExecuteScalar("SELECT FULLNAME FROM USERMASTER WHERE USERID='" + SqlText(cmb.Value) + "'").ToString();
@@ -394,6 +394,7 @@ namespace EvlaVia
                                     PROP_IDS = GrdMain.GetRowValues(i, "PROPERTYID").ToString();
                                     PROP_VALUES = cmb.Text.Trim();
                                     DSP_VALUE = GrdMain.GetRowValues(i, "PROPERTYNAME").ToString() + " = " + tempval;
+                                    tempval = Convert.ToString(cmb.Value);
                                     blnFirst = false;
                                 }
                                 else
