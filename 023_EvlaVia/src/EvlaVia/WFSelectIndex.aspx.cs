@@ -270,6 +270,10 @@ namespace EvlaVia
                         cmbDyUser.TextField = "UNAME";
                         cmbDyUser.ImageUrlField = "ICON";
                         cmbDyUser.DataBind();
+                        if (e.GetValue("PROPERTYVALUE").ToString() != "")
+                        {
+                            cmbDyUser.Value = e.GetValue("PROPERTYVALUE").ToString();
+                        }
                         objDB.closeConnection();
                         break;
                 }
