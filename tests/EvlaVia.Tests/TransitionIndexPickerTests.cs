@@ -64,5 +64,23 @@ namespace EvlaVia.Tests
             Assert.Contains("\"cpPropertyIDs\":\"PR0861,PR0862\"", picked);
             Assert.Contains("\"cpDisplayValue\":\"Approver85 = " + Sql("SELECT FULLNAME FROM USERMASTER WHERE USERID = 'UR0001'") + "; Checker85 = \"", picked);
         }
+
+        [Fact]
+        public void AUserPickedForTheFirstTickedIndexIsHandedBackAsHisIdAndShownWhenThePickerReopens()
+        {
+            Sql("INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE, PROPERTYDESC, DYNAMIC_TAGS) VALUES ('PR9461', 'Reviewer9461', 'UserGroup', 'Reviewer', N'True♠False♠False')");
+            LoginToExplorer();
+            // Reviewer9461 ticked with Administrator picked, OK: the values hand back his id, the text his name
+            const string picker = "WFSelectIndex.aspx?UNIKEY=r9461&PROPID=&PROPVAL=";
+            string page = Get(picker);
+            string row = Regex.Match(page, "<tr data-key=\"PR9461\".*?</tr>", RegexOptions.Singleline).Value;
+            string tick = Regex.Match(row, "name=\"([^\"]*chkAdd)\"").Groups[1].Value, user = Regex.Match(row, "name=\"([^\"]*cmbDyUser_\\d+)\"").Groups[1].Value;
+            string picked = Post(picker, page, new Dictionary<string, string> { { "__EVENTTARGET", "cbPnlMenu" }, { "__EVENTARGUMENT", "Save" }, { tick, tick }, { user, "UR0001" } });
+            Assert.Contains("\"cpPropertyIDs\":\"PR9461\",\"cpPropertyValues\":\"UR0001\",\"cpDisplayValue\":\"Reviewer9461 = " + Sql("SELECT FULLNAME FROM USERMASTER WHERE USERID = 'UR0001'") + "\"", picked);
+            // reopened with what it handed back, the row's list shows Administrator picked
+            string reopened = Get("WFSelectIndex.aspx?UNIKEY=r9461&PROPID=PR9461&PROPVAL=UR0001");
+            row = Regex.Match(reopened, "<tr data-key=\"PR9461\".*?</tr>", RegexOptions.Singleline).Value;
+            Assert.Matches("<option[^>]*value=\"UR0001\"[^>]*selected|<option[^>]*selected[^>]*value=\"UR0001\"", row);
+        }
     }
 }
