@@ -471,24 +471,28 @@ namespace EvlaVia
                                     {
                                         case ".DOC":
                                             wordDoc1.LoadDocument(stream1, DocumentFormat.Doc);
+                                            stream1.SetLength(0);
                                             wordDoc1.ExportToPdf(stream1);
                                             break;
 
                                         case ".DOCX":
 
                                             wordDoc1.LoadDocument(stream1, DocumentFormat.OpenXml);
+                                            stream1.SetLength(0);
                                             wordDoc1.ExportToPdf(stream1);
                                             break;
 
                                         case ".XLS":
 
                                             ExlDoc.LoadDocument(stream1, DevExpress.Spreadsheet.DocumentFormat.Xls);
+                                            stream1.SetLength(0);
                                             ExlDoc.ExportToPdf(stream1);
                                             break;
 
                                         case ".XLSX":
 
                                             ExlDoc.LoadDocument(stream1, DevExpress.Spreadsheet.DocumentFormat.OpenXml);
+                                            stream1.SetLength(0);
                                             ExlDoc.ExportToPdf(stream1);
                                             break;
                                     }
