@@ -25,19 +25,19 @@ namespace RESTMelranex
         [OperationContract]
         [WebGet(BodyStyle = WebMessageBodyStyle.Wrapped,
       ResponseFormat = WebMessageFormat.Xml,
-      UriTemplate = "/modifiedfolders/v1/days/{Days}?TokenID={TokenID}&UserID={UserID}")]
+      UriTemplate = "/modifiedfolders/v1?Days={Days}&TokenID={TokenID}&UserID={UserID}")]
         Folders GetModifiedFoldersByDays(string TokenID, int Days, string UserID = "");
 
         [OperationContract]
         [WebGet(BodyStyle = WebMessageBodyStyle.Wrapped,
       ResponseFormat = WebMessageFormat.Xml,
-      UriTemplate = "/newfolders/v1/days/{Days}?TokenID={TokenID}&UserID={UserID}")]
+      UriTemplate = "/newfolders/v1?Days={Days}&TokenID={TokenID}&UserID={UserID}")]
         Folders GetNewFoldersByDays(string TokenID, int Days, string UserID = "");
 
         [OperationContract]
         [WebGet(BodyStyle = WebMessageBodyStyle.Wrapped,
       ResponseFormat = WebMessageFormat.Xml,
-      UriTemplate = "/accessedfolders/v1/days/{Days}?TokenID={TokenID}&UserID={UserID}")]
+      UriTemplate = "/accessedfolders/v1?Days={Days}&TokenID={TokenID}&UserID={UserID}")]
         Folders GetAccessedFoldersByDays(string TokenID, int Days, string UserID = "");
 
         [OperationContract]
