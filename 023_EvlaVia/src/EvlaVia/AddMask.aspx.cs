@@ -96,6 +96,14 @@ namespace EvlaVia
             {
                 Common.Error_Display(ex);
             }
+            finally
+            {
+                if (objDB != null)
+                {
+                    objDB.closeConnection();
+                    objDB.Dispose();
+                }
+            }
 
         }
         private void fillmasklookup(String MaskID)
