@@ -77,11 +77,11 @@ namespace EvlaVia
         {
             try
             {
+                objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
+                objDB.OpenConnection();
                 do
                 {
                     rndNo = GetPassword();
-                    objDB = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
-                    objDB.OpenConnection();
 
                 } while (Convert.ToInt32(objDB.cmdExecuteScalar("SELECT COUNT(*) FROM SHARELINK WHERE TOKENID = '" + rndNo + "'", false)) > 0);
                 objDB.cmdExecuteNonQuery("INSERT INTO SHARELINK(TOKENID,FFID,USERID,PWD) VALUES('" + rndNo + "','FD00000001','UR0001'" + ",NULL)", null, null, null, null);
@@ -91,6 +91,14 @@ namespace EvlaVia
             catch (Exception ex)
             {
                 Common.Error_Display(ex);
+            }
+            finally
+            {
+                if (objDB != null)
+                {
+                    objDB.closeConnection();
+                    objDB.Dispose();
+                }
             }
         }
 
