@@ -304,6 +304,7 @@ namespace EvlaVia
         {
             ArrayList emailalertpara = new ArrayList();
             ArrayList emailalertparaValue = new ArrayList();
+            clsSQLDBOperation objDBOPERATION = null;
 
             try
             {
@@ -334,7 +335,7 @@ namespace EvlaVia
                 // The split does not trim entries. An empty TOUSERID yields one empty user id, and
                 // " 5" keeps its leading space in the lookup.
                 string[] ToUsers = TOUSERID.Split(new string[] { "," }, StringSplitOptions.None);
-                clsSQLDBOperation objDBOPERATION = new clsSQLDBOperation(Common.GetConnStr());                
+                objDBOPERATION = new clsSQLDBOperation(Common.GetConnStr());
                 objDBOPERATION.OpenConnection();
 
                 string StrCRFROMUSER = clsAppSetting.ApplicationSetting.UserID;
@@ -541,6 +542,10 @@ namespace EvlaVia
             }
             finally
             {
+                if (objDBOPERATION != null)
+                {
+                    objDBOPERATION.closeConnection();
+                }
                 emailalertpara = null;
                 emailalertparaValue = null;
             }
