@@ -781,10 +781,11 @@ namespace EvlaVia
         {
             ArrayList emailalertpara = new ArrayList();
             ArrayList emailalertparaValue = new ArrayList();
+            clsSQLDBOperation objsqlDB = null;
 
             try
             {
-                clsSQLDBOperation objsqlDB = new clsSQLDBOperation(Common.GetConnStr());
+                objsqlDB = new clsSQLDBOperation(Common.GetConnStr());
                 objsqlDB.OpenConnection();
 
                 string StrCRFROMUSER = clsAppSetting.ApplicationSetting.UserID;
@@ -844,6 +845,10 @@ namespace EvlaVia
             }
             finally
             {
+                if (objsqlDB != null)
+                {
+                    objsqlDB.closeConnection();
+                }
                 emailalertpara = null;
                 emailalertparaValue = null;
             }
