@@ -172,8 +172,7 @@ Public Class dvUserDefaults
                 If XtraMessageBox.Show(Me, My.Resources.Resources.M2, strGalbeRioTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                     objUser.Dispose()
                     objUser = New JalraVex.MelranexUserSettings.UserSettings("UR0000", _controlUseAt)
-                    ' Reset loads CurrentValue, while the other load paths use DefaultValue.
-                    objUser.GetAllSettings(JalraVex.MelranexUserSettings.UserSettings.ValueType.CurrentValue)
+                    objUser.GetAllSettings(JalraVex.MelranexUserSettings.UserSettings.ValueType.DefaultValue)
                     prpUserDefaults.SelectedObject = objUser
                 End If
             End If
