@@ -481,7 +481,7 @@ Public Class frmWFDesigner
             objStep.ENABLENOTIFICATION = False : objStep.REMINDERTO = "" : objStep.REMINDERSUBJECT = "" : objStep.REMINDERMESSAGE = ""
             objStep.REMINDBEFORE = 0 : objStep.REMINDUNIT = 0
             objStep.PREVENTDELEGATE = False
-            objStep.ENABLEAUTOTRANSITION = False : objStep.AUTOTRANSFLG = objStep.AUTOTRANSDAYS = 0
+            objStep.ENABLEAUTOTRANSITION = False : objStep.AUTOTRANSFLG = AutomaticTransitionFlag.NoActionTaken : objStep.AUTOTRANSDAYS = 0
             objStep.AUTOTRANSINDEXES = "" : objStep.AUTOTRANSINDEXVAL = "" : objStep.AUTOTRANSINDEXCONDITION = Nothing : objStep.AUTOTRANSMODE = Nothing
             objStep.AUTOTRANSTO = ""
             objStep.ENABLEOVERDUENOTIFICATION = False : objStep.OVERDUEACTIONDAYS = 0 : objStep.OVERDUENOTIFYTO = ""
