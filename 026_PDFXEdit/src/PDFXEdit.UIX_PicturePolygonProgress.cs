@@ -69,17 +69,18 @@ namespace PDFXEdit
 		
 		/// <summary>
 		/// Declared as explicit get/set methods rather than a property because the setter takes the
-		/// tagSIZE by reference; both accessors share DispId 1610809348.
+		/// tagSIZE by reference; both accessors share DispId 1610809348, and the getter stays before
+		/// the setter, as in the interface's vtable.
 		/// </summary>
 		[MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
 		[SpecialName]
 		[DispId(1610809348)]
-		void set_ImageSize([In] ref tagSIZE nImageSize);
+		tagSIZE get_ImageSize();
 		
 		[MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
 		[SpecialName]
 		[DispId(1610809348)]
-		tagSIZE get_ImageSize();
+		void set_ImageSize([In] ref tagSIZE nImageSize);
 		
 		[DispId(1610809350)]
 		int IconScaleType
