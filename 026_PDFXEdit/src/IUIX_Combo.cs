@@ -300,18 +300,16 @@ namespace PDFXEdit
 
         /// <summary>
         /// Declared as a method pair instead of a property because tagSIZE travels by reference;
-        /// both share one dispatch ID, so the setter must stay directly before the getter.
-        /// </summary>
-        [MethodImpl(MethodImplOptions.InternalCall)]
-        [DispId(1610809381)]
-        void set_ItemImageSize([In] ref tagSIZE nImageSize);
-
-        /// <summary>
-        /// Returns tagSIZE by value; this pair shares its dispatch ID with set_ItemImageSize.
+        /// both share one dispatch ID, so the getter must stay directly before the setter.
+        /// Returns tagSIZE by value.
         /// </summary>
         [MethodImpl(MethodImplOptions.InternalCall)]
         [DispId(1610809381)]
         tagSIZE get_ItemImageSize();
+
+        [MethodImpl(MethodImplOptions.InternalCall)]
+        [DispId(1610809381)]
+        void set_ItemImageSize([In] ref tagSIZE nImageSize);
 
         [DispId(1610809383)]
         string CueText
