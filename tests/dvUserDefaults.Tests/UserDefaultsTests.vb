@@ -70,7 +70,7 @@ Public Class UserDefaultsTests
     End Sub
 
     <Fact>
-    Public Sub DefaultsSaveOnlyWithValidLocationsAndResetShowsTheCurrentValues()
+    Public Sub DefaultsSaveOnlyWithValidLocationsAndResetShowsTheSavedDefaults()
         Dim c = Host()
         Assert.Equal(20, Settings(c).WebLogOutOnBrowserIdle)
         Settings(c).WebLogOutOnBrowserIdle = 45
@@ -83,10 +83,12 @@ Public Class UserDefaultsTests
             Assert.Equal({String.Format(Boxes.Res("M6"), "TempLocation"), Boxes.Res("M5")}, b.Texts)
         End Using
         Assert.Equal("45", Idle("UR0000", "DEFAULTVALUE"))
+        ' An unsaved edit, then Reset: the grid shows the stored default again, not the defaults user's CURRENTVALUE (15).
+        Settings(c).WebLogOutOnBrowserIdle = 50
         Using New Boxes(DialogResult.Yes)
             Click(c, "lnkResetLoad")
         End Using
-        Assert.Equal(15, Settings(c).WebLogOutOnBrowserIdle)
+        Assert.Equal(45, Settings(c).WebLogOutOnBrowserIdle)
         c.ParentForm.Dispose()
     End Sub
 
