@@ -116,6 +116,19 @@ Public Class WorkflowTests
         End Using
     End Sub
 
+    ' A step drawn on the designer's page starts with no automatic transition: its flag is "no action taken" (0).
+    <Fact>
+    Public Sub AStepDrawnInTheDesignerHasTheNoActionAutomaticTransitionFlag()
+        Using New Boxes(DialogResult.Yes)
+            Host()
+            Dim f As New frmWFDesigner(frmWFDesigner.OpenMode.Insert)
+            Dim id As String = f.AddStep("Approve", "10,10,80,40")
+            Assert.Equal(JalraVex.AutomaticTransitionFlag.NoActionTaken, f.GetStepProp(id).AUTOTRANSFLG)
+            Assert.Equal(0S, f.GetStepProp(id).AUTOTRANSDAYS)
+            f.Dispose()
+        End Using
+    End Sub
+
     <Fact>
     Public Sub DeletesTheSelectedWorkflowAfterYes()
         Using b As New Boxes(DialogResult.Yes)
