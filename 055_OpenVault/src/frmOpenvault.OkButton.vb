@@ -507,8 +507,10 @@ Partial Public Class frmOpenvault
                             For i As Int16 = 0 To lvdrfl.SelectedItems.Count - 1
                                 arrIDPath.Add(strfolid & "\" & lvdrfl.SelectedItems(i).Tag)
                                 arrNamePath.Add(strnamepath & "\" & lvdrfl.SelectedItems(i).Text)
-                                strnamepath = strnamepath & "\" & lvdrfl.SelectedItems(i).Text
                             Next
+                            ' Each pick's name path starts at the folder shown; strnamepath then
+                            ' names the first pick, as in the single-pick modes (the root check below).
+                            strnamepath = strnamepath & "\" & lvdrfl.SelectedItems(0).Text
                         Else
                             If Len(txtPath.Text) <> 0 Then
                                 arrIDPath.Add(strfolid)
