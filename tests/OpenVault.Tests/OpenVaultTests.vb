@@ -285,6 +285,31 @@ Public Class OpenVaultTests
         f.Dispose()
     End Sub
 
+    ' Two documents of one folder picked together where relations are chosen: each gets its own name path.
+    <Fact>
+    Public Sub RelationPicksOfSeveralDocumentsEachGetTheirOwnNamePath()
+        SqlServerFixture.Scalar("INSERT INTO FOLDERSTRUCTURE (FOLDERID,FOLDERNAME,FOLDERHEADER,OWNERID,SECURITYID,ICONID,FOLDERMODIFIEDDATE) VALUES ('FD09466001','Letters9466','FD00000001','UR0001','SE00000001',1,GETDATE())")
+        For Each n As String() In {({"FL09466001", "first9466.pdf"}), ({"FL09466002", "second9466.pdf"})}
+            SqlServerFixture.Scalar("INSERT INTO CONTAINER (FILEID,FILENAME,FOLDERID,OWNERID,SECURITYID,FILESIZE,FILECREATEDDATE,FILEMODIFIEDDATE) VALUES (@p0,@p1,'FD09466001','UR0001','SE00000001',4096,GETDATE(),GETDATE())", n(0), n(1))
+        Next
+        Try
+            Dim f As frmOpenvault = Open("RELATION")
+            Nav(f, "DV")
+            Pick(f, "Cabinet", True)
+            Pick(f, "Letters9466", True)
+            For Each i As ListViewItem In Find(Of ListView)(f, "lvdrfl").Items
+                i.Selected = i.Text.EndsWith("9466.pdf")
+            Next
+            f.btnOk.PerformClick()
+            Assert.Equal(DialogResult.OK, f.DialogResult)
+            Assert.Equal({"Repository\Cabinet\Letters9466\first9466.pdf", "Repository\Cabinet\Letters9466\second9466.pdf"}, f.arrNamePath.Cast(Of String).OrderBy(Function(p) p).ToArray)
+            f.Dispose()
+        Finally
+            SqlServerFixture.Scalar("DELETE FROM CONTAINER WHERE FOLDERID='FD09466001'")
+            SqlServerFixture.Scalar("DELETE FROM FOLDERSTRUCTURE WHERE FOLDERID='FD09466001'")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub MyWorkspaceListsFavouritesAndRecentFiles()
         Dim f As frmOpenvault = Open("RELATION")
