@@ -17,11 +17,11 @@ Partial Public Class ProfileProperty
         Try
 
 
-            ' Every PROPERTIES row whose DOCID differs from srcdocid is selected, so after removal
-            ' the table holds only the source document's rows.
+            ' The destination's own rows (unless it is the source) are selected, so the copy below
+            ' takes their place; the rows of every other document stay.
             Dim props = From n In dsFl_Prof.Tables("PROPERTIES")
                                      Select n
-                                     Where Not Object.Equals(n("DOCID"), srcdocid)
+                                     Where Not Object.Equals(n("DOCID"), srcdocid) AndAlso Object.Equals(n("DOCID"), destDocid)
 
             If props.Count > 0 Then
                 ' The query re-runs on each props(i) lookup, so removing from the last index down
