@@ -101,6 +101,25 @@ Public Class ProfilePropertyTests
         Assert.Equal({"INV-0002", ""}, copied.Select(Function(r) r("PROPERTYVALUE").ToString).ToArray)
     End Sub
 
+    ' Three documents kept in the import dialog's data; copying the first one's indexes to the second leaves the third's
+    ' as they were, and the second holds the copy once.
+    <Fact>
+    Public Sub CopyingTheIndexesOfOneDocumentKeepsThoseOfTheOthers()
+        Dim p As PP = Open("FL00000002")
+        p.createDSFl_prof()
+        Using b As New Boxes
+            p.setFiledetailsprofiledata("/tmp/9466001.pdf", "9466001.pdf")
+            p.setFiledetailsprofiledata("/tmp/9466002.pdf", "9466002.pdf")
+            p.gvProfile.SetRowCellValue(1, "PROPERTYVALUE", "Acme9466")
+            p.setFiledetailsprofiledata("/tmp/9466003.pdf", "9466003.pdf")
+            p.copyProfiledata("/tmp/9466001.pdf", "/tmp/9466002.pdf")
+            Assert.Empty(b.Texts)
+        End Using
+        Dim props As DataTable = p.dsFl_Prof.Tables("PROPERTIES")
+        Assert.Equal({"INV-0002", "Acme9466"}, props.Select("DOCID='/tmp/9466003.pdf'").Select(Function(r) r("PROPERTYVALUE").ToString).ToArray)
+        Assert.Equal({"INV-0002", ""}, props.Select("DOCID='/tmp/9466002.pdf'").Select(Function(r) r("PROPERTYVALUE").ToString).ToArray)
+    End Sub
+
     ' The import dialog (009) shows a document's kept indexes again when it is clicked, also while no profile is picked.
     <Fact>
     Public Sub ShowsTheKeptIndexesOfADocumentWhileNoProfileIsPicked()
