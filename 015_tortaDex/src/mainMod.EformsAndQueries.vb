@@ -306,9 +306,9 @@ Partial Module mainMod
             UpgradeRules = rule.ToString()
 
         Catch ex As Exception
-            ' On failure the text "False" is returned instead of throwing, so the caller carries
-            ' on.
-            UpgradeRules = CStr(False)
+            ' As in the form passes, a failure goes to EformUpdater, which logs it and returns
+            ' False; the form's rules are not written.
+            Throw
         End Try
 
     End Function
