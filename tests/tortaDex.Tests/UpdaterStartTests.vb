@@ -50,6 +50,24 @@ Public Class UpdaterStartTests
         Assert.True(CInt(SqlServerFixture.Scalar("SELECT COUNT(*) FROM sys.objects WHERE type='P'")) > 100)
     End Sub
 
+    ' The 11.0 eForm upgrade of a form whose rules quote an action's id with single quotes (no double quote follows it):
+    ' the step fails (False, as the updater's log and rollback take it) and the form's rules stay as they were.
+    <Fact>
+    Public Sub EformUpgradeThatCannotReadTheRulesFailsAndKeepsThem()
+        Dim rules As String = System.Net.WebUtility.HtmlEncode("<div><select id='idApplyActionTo_3'></select></div></div>")
+        SqlServerFixture.Scalar("INSERT INTO WEBEFORM_MASTER (EFORMID, NAME, FORMDATA, RULEDATA) VALUES ('9466001', 'Leave 9466', '<div>form</div>', @p0)", rules)
+        Dim conn As New SqlConnection(SqlServerFixture.ConnectionString)
+        conn.Open()
+        M.GetField("conn").SetValue(Nothing, conn)
+        Try
+            Assert.False(CBool(M.GetMethod("EformUpdater").Invoke(Nothing, {"11.0"})))
+            Assert.Equal(rules, CStr(SqlServerFixture.Scalar("SELECT RULEDATA FROM WEBEFORM_MASTER WHERE EFORMID = '9466001'")))
+        Finally
+            SqlServerFixture.Scalar("DELETE FROM WEBEFORM_MASTER WHERE EFORMID = '9466001'")
+            conn.Close()
+        End Try
+    End Sub
+
     ' An update resumed at its last step moves each file kept under Docs (its folders' ids, then its own) into the
     ' database.
     <Fact>
