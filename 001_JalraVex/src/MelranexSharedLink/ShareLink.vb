@@ -289,19 +289,16 @@ Namespace MelranexSharedLink
                 arrDataType.Add(SqlDbType.NVarChar)
 
                 arrParam.Add("WATERMARKPDF")
-                ' WATERMARKPDF and WATERMARKID are read from this instance, not from
-                ' objSharedLink. The values sent are Me's even when a different object is passed
-                ' in.
-                arrValue.Add(WATERMARKPDF)
+                arrValue.Add(objSharedLink.WATERMARKPDF)
                 arrParamLength.Add(1)
                 arrLogic.Add(1)
                 arrDataType.Add(SqlDbType.Bit)
 
                 arrParam.Add("WATERMARKID")
-                arrValue.Add(WATERMARKID)
+                arrValue.Add(objSharedLink.WATERMARKID)
                 ' WATERMARKID must not be Nothing. Otherwise Length throws, the procedure is never
                 ' called, and SaveSharedLink returns False.
-                arrParamLength.Add(WATERMARKID.Length)
+                arrParamLength.Add(objSharedLink.WATERMARKID.Length)
                 arrLogic.Add(1)
                 arrDataType.Add(SqlDbType.NVarChar)
 
