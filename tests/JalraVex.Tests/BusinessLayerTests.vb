@@ -37,6 +37,21 @@ Public Class BusinessLayerTests
         Assert.Equal(GalbeRio.ModMain.EncryptString("new-secret", "1m22vvv5"), New MelranexSharedLink.ShareLink("TOKSHARE9462042").PASSWORD)
     End Sub
 
+    ' A fresh ShareLink saves another link handed to it: the link's own watermark is stored.
+    <Fact>
+    Public Sub ShareLinkSavedThroughAnotherInstanceKeepsItsWatermark()
+        Dim link As New MelranexSharedLink.ShareLink With {.TOKENID = "TOKSHARE9466001", .USERID = "UR0002", .SUBJECT = "Plans",
+            .DOCUMENTID = "FL00000001", .RECIPIENTS = "a@b.com", .WATERMARKPDF = True, .WATERMARKID = "9466001"}
+        Try
+            Assert.True(New MelranexSharedLink.ShareLink().SaveSharedLink(SharedSaveMode.Insert, link))
+            Dim r As New MelranexSharedLink.ShareLink("TOKSHARE9466001")
+            Assert.True(r.WATERMARKPDF)
+            Assert.Equal("9466001", r.WATERMARKID)
+        Finally
+            SqlServerFixture.Scalar("DELETE FROM SHARE_RECIPIENTS WHERE TOKENID='TOKSHARE9466001'; DELETE FROM SHARE_LINKS WHERE TOKENID='TOKSHARE9466001'")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub RequestLinkSavedExpiredAndListed()
         Dim q As New MelranexRequestLink.RequestLink With {.TOKENID = "TOKREQ1", .CREATEDBY = "UR0001", .LOCATIONPATH = "\Bills",
