@@ -295,10 +295,9 @@ Namespace MelranexSharedLink
                 arrDataType.Add(SqlDbType.Bit)
 
                 arrParam.Add("WATERMARKID")
-                arrValue.Add(objSharedLink.WATERMARKID)
-                ' WATERMARKID must not be Nothing. Otherwise Length throws, the procedure is never
-                ' called, and SaveSharedLink returns False.
-                arrParamLength.Add(objSharedLink.WATERMARKID.Length)
+                ' An unset WATERMARKID (a link the updater carries over) goes as "", as no watermark.
+                arrValue.Add(If(objSharedLink.WATERMARKID, ""))
+                arrParamLength.Add(If(objSharedLink.WATERMARKID, "").Length)
                 arrLogic.Add(1)
                 arrDataType.Add(SqlDbType.NVarChar)
 
