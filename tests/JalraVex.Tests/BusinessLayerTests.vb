@@ -52,6 +52,22 @@ Public Class BusinessLayerTests
         End Try
     End Sub
 
+    ' A link made as the database updater carries an old one over (no watermark set) is saved.
+    <Fact>
+    Public Sub ShareLinkWithoutAWatermarkSetIsSaved()
+        Dim link As New MelranexSharedLink.ShareLink With {.TOKENID = "TOKSHARE9466002", .USERID = "UR0002", .SUBJECT = "",
+            .COMMENTS = "", .DOCUMENTID = "FL00000001", .PASSWORD = String.Empty}
+        Try
+            Assert.True(link.SaveSharedLink(SharedSaveMode.Insert, link))
+            Dim r As New MelranexSharedLink.ShareLink("TOKSHARE9466002")
+            Assert.Equal("TOKSHARE9466002", r.TOKENID)
+            Assert.False(r.WATERMARKPDF)
+            Assert.Equal("", r.WATERMARKID)
+        Finally
+            SqlServerFixture.Scalar("DELETE FROM SHARE_RECIPIENTS WHERE TOKENID='TOKSHARE9466002'; DELETE FROM SHARE_LINKS WHERE TOKENID='TOKSHARE9466002'")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub RequestLinkSavedExpiredAndListed()
         Dim q As New MelranexRequestLink.RequestLink With {.TOKENID = "TOKREQ1", .CREATEDBY = "UR0001", .LOCATIONPATH = "\Bills",
