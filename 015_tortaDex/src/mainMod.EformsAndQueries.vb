@@ -229,7 +229,7 @@ Partial Module mainMod
                             fname = "id=""idCheckboxOpt_" & fname.Replace("""" & txtTemp(1).ToString().Split(CChar("""")).First().ToString(), """" & varname).ToString()
                             TempData = TempData & fname & "</label>"
                         Else
-                            TempData = TempData & x(j).ToString() & "</label>"
+                            TempData = TempData & x(j).ToString() & If(j = x.Length - 1, "", "</label>")
                         End If
                     Next
                     UpgradeeForm3 = TempData.ToString()
@@ -246,7 +246,7 @@ Partial Module mainMod
                         lLabels = lLabels & arrFields(i).ToString().Split(New String() {"</label>"}, StringSplitOptions.None)(k) & "</label>"
                     End If
                 Next
-                lastValue = lLabels
+                lastValue = "</label>" & lLabels
                 varname = fname.ToString().Split(CChar(">")).Last().ToString()
                 txtTemp = fname.ToString().Split(New String() {"value="""}, StringSplitOptions.None)
                 fname = "id=""idCheckboxOpt_" & fname.Replace("""" & txtTemp(1).ToString().Split(CChar("""")).First().ToString(), """" & varname).ToString()
