@@ -68,6 +68,29 @@ Public Class UpdaterStartTests
         End Try
     End Sub
 
+    ' Runs the 11.0 eForm upgrade on one form of the given markup and returns the markup it stores.
+    Private Function UpgradedForm(ByVal formData As String) As String
+        SqlServerFixture.Scalar("INSERT INTO WEBEFORM_MASTER (EFORMID, NAME, FORMDATA) VALUES ('9466002', 'Survey 9466', @p0)", System.Net.WebUtility.HtmlEncode(formData))
+        Dim conn As New SqlConnection(SqlServerFixture.ConnectionString)
+        conn.Open()
+        M.GetField("conn").SetValue(Nothing, conn)
+        Try
+            Assert.True(CBool(M.GetMethod("EformUpdater").Invoke(Nothing, {"11.0"})))
+            Return System.Net.WebUtility.HtmlDecode(CStr(SqlServerFixture.Scalar("SELECT FORMDATA FROM WEBEFORM_MASTER WHERE EFORMID = '9466002'")))
+        Finally
+            SqlServerFixture.Scalar("DELETE FROM WEBEFORM_MASTER WHERE EFORMID = '9466002'")
+            conn.Close()
+        End Try
+    End Function
+
+    ' A check box group of two options: each option's value becomes its label's text, and each label keeps its one close.
+    <Fact>
+    Public Sub EformUpgradeKeepsTheLabelsOfACheckBoxGroup()
+        Dim box As String = "<label class=""checkbox""><input type=""checkbox"" id=""idCheckboxOpt_{0}"" value=""{1}""><i></i>{2}</label>"
+        Assert.Equal("<div>" & String.Format(box, 1, "Red", "Red") & String.Format(box, 2, "Blue", "Blue") & "</div>",
+                     UpgradedForm("<div>" & String.Format(box, 1, 1, "Red") & String.Format(box, 2, 2, "Blue") & "</div>"))
+    End Sub
+
     ' An update resumed at its last step moves each file kept under Docs (its folders' ids, then its own) into the
     ' database.
     <Fact>
