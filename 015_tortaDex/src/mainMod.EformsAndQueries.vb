@@ -180,7 +180,7 @@ Partial Module mainMod
                             fname = "id=""idRadioOpt_" & fname.Replace("""" & txtTemp(1).ToString().Split(CChar("""")).First().ToString(), """" & varname).ToString()
                             TempData = TempData & fname & "</label>"
                         Else
-                            TempData = TempData & x(j).ToString() & "</label>"
+                            TempData = TempData & x(j).ToString() & If(j = x.Length - 1, "", "</label>")
                         End If
                     Next
                     UpgradeeForm2 = TempData.ToString()
@@ -188,7 +188,7 @@ Partial Module mainMod
                 End If
                 Dim lLabels As String = ""
                 For k As Int16 = 1 To arrFields(i).ToString().Split(New String() {"</label>"}, StringSplitOptions.None).Length - 1 Step 1
-                    lLabels = lLabels & arrFields(i).ToString().Split(New String() {"</label>"}, StringSplitOptions.None)(k)
+                    lLabels = lLabels & If(k = 1, "", "</label>") & arrFields(i).ToString().Split(New String() {"</label>"}, StringSplitOptions.None)(k)
                 Next
                 lastValue = "</label>" & lLabels
                 varname = fname.ToString().Split(CChar(">")).Last().ToString()
