@@ -91,6 +91,16 @@ Public Class UpdaterStartTests
                      UpgradedForm("<div>" & String.Format(box, 1, 1, "Red") & String.Format(box, 2, 2, "Blue") & "</div>"))
     End Sub
 
+    ' Two radio groups with labelled fields between them: each option's value becomes its label's text, and the labels
+    ' between the groups keep their closes.
+    <Fact>
+    Public Sub EformUpgradeKeepsTheLabelsBetweenRadioGroups()
+        Dim radio As String = "<div><label class=""radio""><input type=""radio"" id=""idRadioOpt_{0}"" value=""{1}""><i></i>{2}</label></div>"
+        Dim between As String = "<label>Name</label><input type=""text"" /><label>Age</label>"
+        Assert.Equal(String.Format(radio, 1, "Yes", "Yes") & between & String.Format(radio, 2, "No", "No"),
+                     UpgradedForm(String.Format(radio, 1, 1, "Yes") & between & String.Format(radio, 2, 2, "No")))
+    End Sub
+
     ' An update resumed at its last step moves each file kept under Docs (its folders' ids, then its own) into the
     ' database.
     <Fact>
