@@ -99,6 +99,7 @@ namespace EvlaVia
                             }
 
                         }
+                        objDB.closeConnection();
                         FillGrid();
                         UPMain.Update();
                     }

@@ -2875,6 +2875,7 @@ namespace EvlaVia
         {
             ArrayList paramname = new ArrayList();
             ArrayList paramvalue = new ArrayList();
+            DBOperation.clsSQLDBOperation objdb = null;
             try
             {
 
@@ -2884,7 +2885,7 @@ namespace EvlaVia
 
                 String[] arrInAvailableList = TOUSERID.Split(new string[] { "," }, StringSplitOptions.None);
 
-                DBOperation.clsSQLDBOperation objdb = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
+                objdb = new DBOperation.clsSQLDBOperation(Common.GetConnStr());
                 objdb.OpenConnection();
 
                 String strEmailFrom;
@@ -3030,6 +3031,10 @@ namespace EvlaVia
             }
             finally
             {
+                if (objdb != null)
+                {
+                    objdb.closeConnection();
+                }
                 paramname = null;
                 paramvalue = null;
             }
