@@ -459,7 +459,7 @@ Partial Friend Class frmWatchFolderWizard
         End Try
     End Sub
 
-    Private Sub rpilookupedit_ProcessNewValue(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ProcessNewValueEventArgs) Handles rpilookupedit.ProcessNewValue
+    Private Sub rpilookupedit_ProcessNewValue(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ProcessNewValueEventArgs)
 
         Try
 
