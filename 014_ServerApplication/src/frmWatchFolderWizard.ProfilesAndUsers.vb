@@ -494,7 +494,7 @@ Partial Friend Class frmWatchFolderWizard
                 ' The text is written straight into the focused grid cell, because the lookup's
                 ' value member is the same text.
                 gvProperty.SetRowCellValue(gvProperty.FocusedRowHandle, gvProperty.FocusedColumn, e.DisplayValue)
-                lkp.EditValue = lkp.Properties.GetDataSourceRowByDisplayValue(e.DisplayValue)
+                lkp.EditValue = lkp.Properties.GetKeyValueByDisplayValue(e.DisplayValue)
                 ' Handled tells the editor to accept the typed value instead of rejecting it.
                 e.Handled = True
             End If
