@@ -359,7 +359,7 @@ Public Class frmSetIndex
         End Try
     End Sub
 
-    Private Sub repLkpupEdit_ButtonClick(sender As Object, e As ButtonPressedEventArgs) Handles repLkpupEdit.ButtonClick
+    Private Sub repLkpupEdit_ButtonClick(sender As Object, e As ButtonPressedEventArgs)
         Try
             ' The editor's own Combo button matches neither kind and opens the normal list.
             If e.Button.Kind = ButtonPredefines.Delete Then
@@ -399,7 +399,7 @@ Public Class frmSetIndex
     ''' directly with a fresh ProcessNewValueEventArgs. It works on gvIndex.ActiveEditor, so an
     ''' editor must be open on the focused row.
     ''' </summary>
-    Private Sub repLkpupEdit_ProcessNewValue(sender As Object, e As ProcessNewValueEventArgs) Handles repLkpupEdit.ProcessNewValue
+    Private Sub repLkpupEdit_ProcessNewValue(sender As Object, e As ProcessNewValueEventArgs)
         Try
             Dim LKPedit As LookUpEdit = gvIndex.ActiveEditor, strPID As String
             Dim strLookUpPropertyID As String = CType(gvIndex.GetRowCellValue(gvIndex.FocusedRowHandle, "PROPERTYID"), String)
