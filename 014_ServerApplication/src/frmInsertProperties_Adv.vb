@@ -294,7 +294,7 @@ Public Class frmInsertProperties_ADV
     ''' clears the cell. Other text becomes a new list row unless a row with the same P1 already
     ''' exists.
     ''' </summary>
-    Private Sub repLkpupEdit_ProcessNewValue(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ProcessNewValueEventArgs) Handles repLkpupEdit.ProcessNewValue
+    Private Sub repLkpupEdit_ProcessNewValue(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ProcessNewValueEventArgs)
         Try
 
             Dim ledit As DevExpress.XtraEditors.LookUpEdit = gvProperty.ActiveEditor
