@@ -25,7 +25,10 @@ Public Class frmInstallIfilter
         Try
             showDispaly = New DisplaySafe(AddressOf changeLables)
             Me.Invoke(showDispaly, "download", True, False)
-            downloadIfilter()
+            If downloadIfilter() Then
+                Me.Invoke(showDispaly, "download", False, False)
+                Shell("msiexec /i " & """" & Path.GetTempPath() + "\PDFFilter64Setup.msi" & """" & " /quiet /qn /norestart", AppWinStyle.Hide, True)
+            End If
 
         Catch ex As Exception
             WriteLogServer(ex.ToString)
