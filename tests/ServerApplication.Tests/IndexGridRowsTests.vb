@@ -47,6 +47,49 @@ Public Class IndexGridRowsTests
         Assert.Equal({"scrolled 0", "PROPERTYNAME=Subject,To", "PROPERTYVALUE=v0,v1"}, shown)
     End Sub
 
+    ' Watch folder wizard, Add, Subject (a TEXT index) ticked, OK: the index grid handed to check, then the wizard closed.
+    Private Shared Sub OnSubjectRow(ByVal check As Action(Of GridView))
+        Dim source As String = Path.Combine(Path.GetTempPath(), "w" & Guid.NewGuid.ToString("N").Substring(0, 8))
+        Directory.CreateDirectory(source)
+        Dim f As frmServer = Open("frmServer_trvLeft_Node9")
+        Using b As New Boxes(Sub(d)
+                                 Boxes.Find(Of TextEdit)(d, "txtName").Text = Path.GetFileName(source)
+                                 Boxes.Find(Of TextEdit)(d, "txtwatchfolderpath").Text = source
+                                 Boxes.Find(Of RadioGroup)(d, "RbtnDestOpt").SelectedIndex = 0
+                                 Click(d, "btnNext")
+                                 Click(d, "btnAdd")
+                                 check(View(d, "grdProperty"))
+                                 d.Close()
+                             End Sub, DialogResult.Yes)
+            b.On(Of frmPropertySelect)(Sub(d)
+                                           Boxes.Find(Of TreeView)(d, "trvProperty").Nodes.Cast(Of TreeNode).First(Function(x) x.Text = "Subject").Checked = True
+                                           Click(d, "btnOk")
+                                       End Sub)
+            Click(f, "cmdNewWatchFolder")
+        End Using
+        f.Dispose()
+    End Sub
+
+    ' A value typed into the Value cell's box, then Enter.
+    Private Shared Sub TypeValue(ByVal gv As GridView, ByVal text As String)
+        ClickCell(gv.GridControl, 0, "PROPERTYVALUE")
+        CType(gv.ActiveEditor, TextEdit).MaskBox.Text = text
+        Raise(gv.ActiveEditor, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+    End Sub
+
+    ' A new value typed into a TEXT index's cell is listed once in that cell's list when it is opened again.
+    <Fact>
+    Public Sub ANewTextValueIsListedOnce()
+        Dim listed As New List(Of String)
+        OnSubjectRow(Sub(gv)
+                         TypeValue(gv, "Alpha 9463001")
+                         ClickCell(gv.GridControl, 0, "PROPERTYVALUE")
+                         Dim t As DataTable = CType(CType(gv.ActiveEditor, LookUpEdit).Properties.DataSource, DataTable)
+                         listed.AddRange(t.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("P1"))).Where(Function(v) v.EndsWith("9463001")))
+                     End Sub)
+        Assert.Equal({"Alpha 9463001"}, listed)
+    End Sub
+
     ' A press on a row with Ctrl or Shift held, as the system sends it (MK_CONTROL 8, MK_SHIFT 4 with the button's message).
     Private Shared Sub Press(ByVal gd As DevExpress.XtraGrid.GridControl, ByVal row As Integer, ByVal keys As Integer)
         Dim d As DataGridView = gd.Controls.OfType(Of DataGridView)().First
