@@ -90,6 +90,23 @@ Public Class IndexGridRowsTests
         Assert.Equal({"Alpha 9463001"}, listed)
     End Sub
 
+    ' A new value typed into a TEXT index's cell: the cell's box holds that text as its value all along (the list's
+    ' value is the text), never a row of the list.
+    <Fact>
+    Public Sub ANewTextValueIsTheBoxsValue()
+        Dim values As New List(Of String)
+        OnSubjectRow(Sub(gv)
+                         ClickCell(gv.GridControl, 0, "PROPERTYVALUE")
+                         Dim ed As LookUpEdit = CType(gv.ActiveEditor, LookUpEdit)
+                         AddHandler ed.EditValueChanged, Sub(s, e) values.Add(If(ed.EditValue Is Nothing, "", ed.EditValue.GetType().Name & ":" & ed.EditValue.ToString))
+                         ed.MaskBox.Text = "Beta 9463001"
+                         Raise(ed, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+                         values.Add("cell:" & CStr(gv.GetRowCellValue(0, "PROPERTYVALUE")))
+                     End Sub)
+        Assert.All(values.Take(values.Count - 1), Sub(v) Assert.Equal("String:Beta 9463001", v))
+        Assert.Equal("cell:Beta 9463001", values.Last)
+    End Sub
+
     ' A press on a row with Ctrl or Shift held, as the system sends it (MK_CONTROL 8, MK_SHIFT 4 with the button's message).
     Private Shared Sub Press(ByVal gd As DevExpress.XtraGrid.GridControl, ByVal row As Integer, ByVal keys As Integer)
         Dim d As DataGridView = gd.Controls.OfType(Of DataGridView)().First
