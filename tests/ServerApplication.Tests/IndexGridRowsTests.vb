@@ -107,6 +107,28 @@ Public Class IndexGridRowsTests
         Assert.Equal("cell:Beta 9463001", values.Last)
     End Sub
 
+    ' The index values dialog on every index: a new value with an apostrophe typed into Subject's cell (a TEXT index) is
+    ' listed once in that cell's list when it is opened again.
+    <Fact>
+    Public Sub ANewTextValueWithAnApostropheIsListedOnceInTheIndexValuesDialog()
+        Dim listed As New List(Of String)
+        Using b As New Boxes()
+            Dim d As New frmInsertProperties_ADV("")
+            d.Show()
+            Application.DoEvents()
+            Dim gv As GridView = View(d, "gdProperty")
+            Dim row As Integer = Rows(gv, "PROPERTYNAME").IndexOf("Subject")
+            ClickCell(gv.GridControl, row, "PROPERTYVALUE")
+            CType(gv.ActiveEditor, TextEdit).MaskBox.Text = "O'Hara 9463001"
+            Raise(gv.ActiveEditor, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+            ClickCell(gv.GridControl, row, "PROPERTYVALUE")
+            Dim t As DataTable = CType(CType(gv.ActiveEditor, LookUpEdit).Properties.DataSource, DataTable)
+            listed.AddRange(t.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("P1"))).Where(Function(v) v.EndsWith("9463001")))
+            d.Dispose()
+        End Using
+        Assert.Equal({"O'Hara 9463001"}, listed)
+    End Sub
+
     ' A press on a row with Ctrl or Shift held, as the system sends it (MK_CONTROL 8, MK_SHIFT 4 with the button's message).
     Private Shared Sub Press(ByVal gd As DevExpress.XtraGrid.GridControl, ByVal row As Integer, ByVal keys As Integer)
         Dim d As DataGridView = gd.Controls.OfType(Of DataGridView)().First
