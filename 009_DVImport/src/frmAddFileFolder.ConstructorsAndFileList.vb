@@ -145,9 +145,9 @@ Partial Public Class frmAddFileFolder
                 strFolderHeader = strParentID.ToString.Substring(strParentID.ToString.LastIndexOf("\") + 1)
                 ' Takes the 10 characters just before the last backslash. For example,
                 ' "\0000000001\Docs" gives header "Docs" and sectionID "0000000001". With fewer
-                ' than 10 characters there, Substring throws and the Catch below logs it, leaving
-                ' the form partly set up.
-                sectionID = strParentID.Substring(strParentID.LastIndexOf("\") - 10, 10)
+                ' than 10 characters there (a cabinet, "\CB00000001"), no parent's sections apply
+                ' and sectionID stays unset.
+                If strParentID.LastIndexOf("\") >= 10 Then sectionID = strParentID.Substring(strParentID.LastIndexOf("\") - 10, 10)
             Else
                 strFolderHeader = strParentID
             End If
