@@ -147,7 +147,7 @@ Partial Public Class frmAddFileFolder
 
                             Dim datarownewname As String = String.Empty
 
-                            If trvAdd.FocusedNode("FILEFOLDER") = "FF" Then
+                            If trvAdd.FocusedNode("FILEFOLDER") = "F" Then
                                 Dim datarowToSearch As DataRow
                                 Dim oldDir As String
 
@@ -241,7 +241,7 @@ Partial Public Class frmAddFileFolder
                                 txtfilename.Text = strval
                                 Dim datarownewname As String = String.Empty
 
-                                If trvAdd.FocusedNode("FILEFOLDER") = "FF" Then
+                                If trvAdd.FocusedNode("FILEFOLDER") = "F" Then
                                     Dim datarowToSearch As DataRow
                                     Dim oldDir As String
 
