@@ -1178,9 +1178,11 @@ Partial Public Class frmgdpict_scanner
             End If
 
         Catch ex As Exception
-            ' The error is logged and not rethrown. The Finally block restores the cursor and the
-            ' gallery state.
+            ' The error is logged and not rethrown. Both import buttons are enabled again so the
+            ' import can be retried; the Finally block restores the cursor and the gallery state.
             WriteLogError(LogLocation.Both, ex)
+            btnSimImport.Enabled = True
+            btnImportSel.Enabled = True
         Finally
             WaitDialogFormClose(False)
             DefaultCursorSB()
