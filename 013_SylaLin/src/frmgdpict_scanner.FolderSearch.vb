@@ -288,8 +288,9 @@ Partial Public Class frmgdpict_scanner
                     ' matched against fresh nodes.
                     tmpnode.Nodes.Clear()
                     tmpnode.HasChildren = True
-                    ' Top-level nodes are drawers and load through Filldrawer_Batch. Deeper nodes
-                    ' load through FillFolder_Batch.
+                    ' The nodes walked are the root's children and below (Level 1 and deeper), so
+                    ' each loads its folders through FillFolder_Batch; Filldrawer_Batch lists the
+                    ' drawers under the root (Level 0) only.
                     If tmpnode.Level = 0 Then Filldrawer_Batch(tmpnode) Else FillFolder_Batch(tmpnode)
 
                     tmpnode.Expanded = True
