@@ -155,6 +155,7 @@ Partial Public Class frmAddFileFolder
 
                                 If Not datarowToSearch Is Nothing Then
                                     Dim rind As Int32 = dsTree.Tables("SOURCE").Rows.IndexOf(datarowToSearch)
+                                    datarowToSearch("NAME") = strval
                                     ' The focused node's DIR is updated before the following rows,
                                     ' and the node is renamed through RenameNode.
                                     trvAdd.FocusedNode("DIR") = ReplaceFirstOccurrence(trvAdd.FocusedNode("DIR").ToString, oldFileName, strval)
@@ -249,6 +250,7 @@ Partial Public Class frmAddFileFolder
 
                                     If Not datarowToSearch Is Nothing Then
                                         Dim rind As Int32 = dsTree.Tables("SOURCE").Rows.IndexOf(datarowToSearch)
+                                        datarowToSearch("NAME") = strval
                                         trvAdd.FocusedNode("DIR") = ReplaceFirstOccurrence(trvAdd.FocusedNode("DIR").ToString, oldFileName, strval)
                                         RenameNode(trvAdd.FocusedNode, oldFileName, strval)
 
