@@ -33,11 +33,11 @@ Public Class ImportFailureRetryTests
                                                Dim prof = CType(c("PropProfSim"), ProfileProperty.ProfileProperty)
                                                CType(GetType(ProfileProperty.ProfileProperty).GetProperty("lkpProfile", nf).GetValue(prof), DevExpress.XtraEditors.LookUpEdit).EditValue = "PF0001"
                                                CType(c("btnScan"), DevExpress.XtraEditors.SimpleButton).PerformClick()
-                                               Wait(30)
+                                               ProfileFilingTests.Wait(30)
                                                CType(c("mrusim_filename"), Control).Text = "Retry9464001"
                                                MainModule.objdb.closeConnection()
                                                CType(c("btnSimImport"), DevExpress.XtraEditors.SimpleButton).PerformClick()
-                                               Wait(20)
+                                               ProfileFilingTests.Wait(20)
                                                pages = CType(c("dsscan"), DataSet).Tables("CHILD").Rows.Count
                                                simple = CType(c("btnSimImport"), Control).Enabled
                                                selected = CType(c("btnImportSel"), Control).Enabled
@@ -53,12 +53,5 @@ Public Class ImportFailureRetryTests
         Assert.Equal(1, pages)
         Assert.True(simple)
         Assert.True(selected)
-    End Sub
-
-    Private Shared Sub Wait(ByVal ticks As Integer)
-        For i As Integer = 1 To ticks
-            Application.DoEvents()
-            Threading.Thread.Sleep(100)
-        Next
     End Sub
 End Class

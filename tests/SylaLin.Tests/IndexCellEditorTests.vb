@@ -42,7 +42,7 @@ Public Class IndexCellEditorTests
                 b.On(Of frmdialogscan)(Sub(d) C(Of DevExpress.XtraEditors.SimpleButton)(d, "btnScanMore").PerformClick())
                 b.On(Of frmgdpict_scanner)(Sub(f)
                                                C(Of DevExpress.XtraEditors.SimpleButton)(f, "btnScan").PerformClick()
-                                               Wait(40)
+                                               ProfileFilingTests.Wait(40)
                                                f.Activate()
                                                C(Of DVImageViewer.DVViewer)(f, "sylaLin").SetDocumentFocus(CInt(C(Of DataSet)(f, "dsscan").Tables("MASTER").Rows(0)("DOCID")))
                                                C(Of Control)(f, "mrusim_filename").Text = "INV-1"
@@ -50,7 +50,7 @@ Public Class IndexCellEditorTests
                                                Dim import = C(Of DevExpress.XtraEditors.SimpleButton)(f, "btnSimImport")
                                                import.Focus()
                                                import.PerformClick()
-                                               Wait(30)
+                                               ProfileFilingTests.Wait(30)
                                                f.Close()
                                            End Sub)
                 MainModule.Main()
@@ -76,13 +76,6 @@ Public Class IndexCellEditorTests
         Return values.ToArray
     End Function
 
-    Private Shared Sub Wait(ByVal ticks As Integer)
-        For i As Integer = 1 To ticks
-            Application.DoEvents()
-            Threading.Thread.Sleep(100)
-        Next
-    End Sub
-
     ' A click into the index cell of Customer (the first row's value): the grid takes the focus and opens its editor.
     Private Shared Sub ClickCustomerCell(ByVal f As frmgdpict_scanner)
         Dim prof = C(Of Object)(f, "PropProfSim")
@@ -91,7 +84,7 @@ Public Class IndexCellEditorTests
         gv.FocusedColumn = gv.Columns("PROPERTYVALUE")
         C(Of Control)(prof, "gdProfile").Focus()
         gv.ShowEditor()
-        Wait(5)
+        ProfileFilingTests.Wait(5)
     End Sub
 
     ' Keys as the keyboard sends them: each to the control that has the focus (a text box takes its character).
@@ -111,7 +104,7 @@ Public Class IndexCellEditorTests
             If Not press.Handled AndAlso TypeOf target Is TextBox Then CType(target, TextBox).SelectedText = ch
         End If
         GetType(Control).GetMethod("OnKeyUp", nf).Invoke(target, {New KeyEventArgs(key)})
-        Wait(1)
+        ProfileFilingTests.Wait(1)
     End Sub
 
     Private Shared Function FocusedIn(ByVal c As Control) As Control
@@ -141,7 +134,7 @@ Public Class IndexCellEditorTests
                                Dim prof = C(Of Object)(f, "PropProfSim")
                                GetType(Control).GetMethod("OnMouseDown", nf).Invoke(C(Of Control)(prof, "gdProfile").Controls.OfType(Of DataGridView).First, {New MouseEventArgs(MouseButtons.Left, 1, 5, 30, 0)})
                                C(Of DevExpress.XtraGrid.Views.Grid.GridView)(prof, "gvProfile").FocusedRowHandle = 1
-                               Wait(3)
+                               ProfileFilingTests.Wait(3)
                            End Sub)
         Assert.Contains(values, Function(v) v.Contains("Sheet 1"))
     End Sub
@@ -177,7 +170,7 @@ Public Class IndexCellEditorTests
         For Each m As String In {"OnMouseDown", "OnMouseUp"}
             GetType(Control).GetMethod(m, nf).Invoke(gallery.Client, {New MouseEventArgs(MouseButtons.Left, 1, at.X, at.Y, 0)})
         Next
-        Wait(3)
+        ProfileFilingTests.Wait(3)
     End Sub
 
     ' A value typed for each document, each document clicked before its value is typed, then the first one clicked
@@ -214,13 +207,13 @@ Public Class IndexCellEditorTests
     ' Import, then the same sheets put into the scanner again and scanned.
     Private Shared Sub ImportAndScanAgain(ByVal f As frmgdpict_scanner)
         C(Of DevExpress.XtraEditors.SimpleButton)(f, "btnSimImport").PerformClick()
-        Wait(30)
+        ProfileFilingTests.Wait(30)
         Dim dir As String = Environment.GetEnvironmentVariable("DVSB_SCANNER_DIR")
         For Each page As String In {"1", "2"}
             File.Copy(Path.Combine(dir, page & ".png"), Path.Combine(dir, "next-" & page & ".png"))
         Next
         C(Of DevExpress.XtraEditors.SimpleButton)(f, "btnScan").PerformClick()
-        Wait(40)
+        ProfileFilingTests.Wait(40)
     End Sub
 
     ' A page of the first batch focused, the batch imported, a second one scanned, then in the scan-job dialog a new
@@ -269,7 +262,7 @@ Public Class IndexCellEditorTests
                       Dim d = C(Of Control)(C(Of Object)(f, "PropProfSim"), "gdProfile").Controls.OfType(Of DataGridView).First
                       Dim cell = d.GetCellDisplayRectangle(d.Columns("colPROPERTYVALUE").Index, 1, False)
                       GetType(Control).GetMethod("OnMouseDown", nf).Invoke(d, {New MouseEventArgs(MouseButtons.Left, 1, cell.X + 10, cell.Y + 5, 0)})
-                      Wait(3)
+                      ProfileFilingTests.Wait(3)
                       offset = d.HorizontalScrollingOffset
                   End Sub)
         Finally
@@ -292,7 +285,7 @@ Public Class IndexCellEditorTests
                   Dim page = CType(gallery.Gallery.Groups(0).Items(0).Tag, DVImageViewer.DVViewer.PageDetails)
                   viewer.SetPageFocus(page.DocId, page.PageId)
                   C(Of DevExpress.XtraBars.BarItem)(f, "tbtnRotateright").PerformClick()
-                  Wait(3)
+                  ProfileFilingTests.Wait(3)
                   ' the white of the first page as the gallery draws it in its item
                   Dim item = gallery.Gallery.Groups(0).Items(0)
                   Using bmp As New Drawing.Bitmap(gallery.Client.Width, gallery.Client.Height)

@@ -69,7 +69,8 @@ Public Class ProfileFilingTests
         End Try
     End Sub
 
-    Private Shared Sub Wait(ByVal ticks As Integer)
+    ' Pumps the window's messages for ticks tenths of a second (also the other test classes' wait).
+    Friend Shared Sub Wait(ByVal ticks As Integer)
         For i As Integer = 1 To ticks
             Application.DoEvents()
             Threading.Thread.Sleep(100)
