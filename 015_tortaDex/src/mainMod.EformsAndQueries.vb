@@ -285,9 +285,9 @@ Partial Module mainMod
                 ' for idApplyActionTo_3". A fragment with no quote makes Substring throw.
                 tempIndex = arrFields(i).Substring(0, arrFields(i).IndexOf(""""))
                 arrFields(i) = arrFields(i).Insert(0, "idApplyActionTo_")
-                ' Replace changes htmlTemplate itself, so later iterations see the ids already
-                ' substituted here rather than _1.
-                htmlTemplate = htmlTemplate.Replace("_1", "_" & tempIndex)
+                ' Each action takes its own copy of the template, its _1 ids renumbered to its index;
+                ' htmlTemplate keeps _1 for the next action.
+                Dim actionTemplate As String = htmlTemplate.Replace("_1", "_" & tempIndex)
 
                 ' A fragment containing neither closing sequence is not appended, so it is absent
                 ' from the result.
@@ -296,10 +296,10 @@ Partial Module mainMod
                     ' 23 is the length of "</select> </div> </div>", so the template lands right
                     ' after that sequence. The 21 below is the length of the variant without
                     ' spaces.
-                    rule = rule.Insert(rule.Length, arrFields(i).Insert(temptextIndex + 23, htmlTemplate))
+                    rule = rule.Insert(rule.Length, arrFields(i).Insert(temptextIndex + 23, actionTemplate))
                 ElseIf arrFields(i).Contains("</select></div></div>") Then
                     Dim temptextIndex As Integer = arrFields(i).IndexOf("</select></div></div>")
-                    rule = rule.Insert(rule.Length, arrFields(i).Insert(temptextIndex + 21, htmlTemplate))
+                    rule = rule.Insert(rule.Length, arrFields(i).Insert(temptextIndex + 21, actionTemplate))
                 End If
             Next
 
