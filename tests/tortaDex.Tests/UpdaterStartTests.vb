@@ -83,6 +83,21 @@ Public Class UpdaterStartTests
         End Try
     End Function
 
+    ' Runs the 11.0 eForm upgrade on one form of the given rules and returns the rules it stores.
+    Private Function UpgradedRules(ByVal ruleData As String) As String
+        SqlServerFixture.Scalar("INSERT INTO WEBEFORM_MASTER (EFORMID, NAME, FORMDATA, RULEDATA) VALUES ('9471001', 'Rules 9471', '<div>form</div>', @p0)", System.Net.WebUtility.HtmlEncode(ruleData))
+        Dim conn As New SqlConnection(SqlServerFixture.ConnectionString)
+        conn.Open()
+        M.GetField("conn").SetValue(Nothing, conn)
+        Try
+            Assert.True(CBool(M.GetMethod("EformUpdater").Invoke(Nothing, {"11.0"})))
+            Return System.Net.WebUtility.HtmlDecode(CStr(SqlServerFixture.Scalar("SELECT RULEDATA FROM WEBEFORM_MASTER WHERE EFORMID = '9471001'")))
+        Finally
+            SqlServerFixture.Scalar("DELETE FROM WEBEFORM_MASTER WHERE EFORMID = '9471001'")
+            conn.Close()
+        End Try
+    End Function
+
     ' A check box group of two options: each option's value becomes its label's text, and each label keeps its one close.
     <Fact>
     Public Sub EformUpgradeKeepsTheLabelsOfACheckBoxGroup()
@@ -99,6 +114,14 @@ Public Class UpdaterStartTests
         Dim between As String = "<label>Name</label><input type=""text"" /><label>Age</label>"
         Assert.Equal(String.Format(radio, 1, "Yes", "Yes") & between & String.Format(radio, 2, "No", "No"),
                      UpgradedForm(String.Format(radio, 1, 1, "Yes") & between & String.Format(radio, 2, 2, "No")))
+    End Sub
+
+    ' A rule of two actions: each action's "Set value of" block takes that action's number in its element ids.
+    <Fact>
+    Public Sub EformUpgradeNumbersTheSetValueBlockOfEachActionOfARule()
+        Dim action As String = "<div><div><select id=""idApplyActionTo_{0}""></select></div></div>"
+        Dim rules As String = UpgradedRules("<div>" & String.Format(action, 2) & String.Format(action, 3) & "</div>")
+        Assert.Equal({"2", "3"}, Text.RegularExpressions.Regex.Matches(rules, "id=""idSetValue_(\d+)""").Cast(Of Text.RegularExpressions.Match).Select(Function(m) m.Groups(1).Value))
     End Sub
 
     ' An update resumed at its last step moves each file kept under Docs (its folders' ids, then its own) into the
