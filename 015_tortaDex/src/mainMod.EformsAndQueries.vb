@@ -289,8 +289,8 @@ Partial Module mainMod
                 ' htmlTemplate keeps _1 for the next action.
                 Dim actionTemplate As String = htmlTemplate.Replace("_1", "_" & tempIndex)
 
-                ' A fragment containing neither closing sequence is not appended, so it is absent
-                ' from the result.
+                ' A fragment containing neither closing sequence (a label naming the selector, say)
+                ' is appended as it is.
                 If arrFields(i).Contains("</select> </div> </div>") Then
                     Dim temptextIndex As Integer = arrFields(i).IndexOf("</select> </div> </div>")
                     ' 23 is the length of "</select> </div> </div>", so the template lands right
@@ -300,6 +300,8 @@ Partial Module mainMod
                 ElseIf arrFields(i).Contains("</select></div></div>") Then
                     Dim temptextIndex As Integer = arrFields(i).IndexOf("</select></div></div>")
                     rule = rule.Insert(rule.Length, arrFields(i).Insert(temptextIndex + 21, actionTemplate))
+                Else
+                    rule = rule.Insert(rule.Length, arrFields(i))
                 End If
             Next
 
