@@ -124,6 +124,13 @@ Public Class UpdaterStartTests
         Assert.Equal({"2", "3"}, Text.RegularExpressions.Regex.Matches(rules, "id=""idSetValue_(\d+)""").Cast(Of Text.RegularExpressions.Match).Select(Function(m) m.Groups(1).Value))
     End Sub
 
+    ' An action whose label names its selector: the label stays in the rules, before the selector and its new block.
+    <Fact>
+    Public Sub EformUpgradeKeepsTheLabelOfARuleAction()
+        Dim action As String = "<div><div><label for=""idApplyActionTo_2"">Apply to</label><select id=""idApplyActionTo_2""></select></div></div>"
+        Assert.StartsWith(action & "<br /><br />", UpgradedRules(action))
+    End Sub
+
     ' An update resumed at its last step moves each file kept under Docs (its folders' ids, then its own) into the
     ' database.
     <Fact>
