@@ -24,7 +24,7 @@ namespace EvlaVia
 
         }
 
-        private static string struserid= clsAppSetting.ApplicationSetting.UserID;
+        private static string struserid { get { return clsAppSetting.ApplicationSetting.UserID; } }
         private static string filename;
 
         private static string SqlUserId()
