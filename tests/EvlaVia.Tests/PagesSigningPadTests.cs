@@ -102,6 +102,17 @@ namespace EvlaVia.Tests
             Assert.Equal("1", Sql("SELECT VERSIONS FROM CONTAINER WHERE FILEID = 'FL09462040'").ToString());
         }
 
+        [Fact]
+        public void TheWebSigningServiceGivesEachSignedInUserHisOwnData()
+        {
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, FULLNAME, EMAIL, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR4721', 'G2SIGNA', PASSWARD, 'Ada Sign', 'g2signa@example.test', '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            Sql("INSERT INTO USERMASTER (USERID, USERNAME, PASSWARD, FULLNAME, EMAIL, DELFLAG, ACTIVE, READONLYUSER, AUTHENTICATION, LOGIN, ALLOWWEBACCESS) SELECT 'UR4722', 'G2SIGNB', PASSWARD, 'Bo Sign', 'g2signb@example.test', '1', 1, 0, 0, 0, 1 FROM USERMASTER WHERE USERID = 'UR0001'");
+            // two users signed in, one after the other, ask the web signing's page (DigitalSign_svc) for their e-mail
+            System.Func<HttpClient, string> email = c => c.PostAsync(site.Url + "DigitalSign_svc.aspx/GetUserData", new StringContent("{\"val\":\"EMAILID\"}", Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Result;
+            Assert.Equal("{\"d\":\"g2signa@example.test\"}", email(Session("G2SIGNA")));
+            Assert.Equal("{\"d\":\"g2signb@example.test\"}", email(Session("G2SIGNB")));
+        }
+
         /// <summary>The authenticator app's code for the secret (RFC 6238: 30-second steps, six digits).</summary>
         static string Totp(string secret, System.DateTime at)
         {
