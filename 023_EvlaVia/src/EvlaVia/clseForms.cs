@@ -1764,7 +1764,7 @@ namespace EvlaVia
                             MemoryStream ms = new MemoryStream();
                             byte[] ThumnailBytes = null;
                             Bitmap DrawImage = new Bitmap(gdPictureImaging1.GetBitmapFromGdPictureImage(outPutImage));
-                            DrawImage.Save(mid, ImageFormat.Png);
+                            DrawImage.Save(ms, ImageFormat.Png);
                             ms.Position = 0;
                             ThumnailBytes = new byte[ms.Length];
                             ms.Read(ThumnailBytes, 0, Convert.ToInt32(ms.Length));
