@@ -98,7 +98,7 @@ namespace EvlaVia.eForms
                         HostName = Dbop.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='WEBHOST'", false).ToString();
                         if (HostName == "-1" || HostName == "" || HostName == null)
                         {
-                            HostName = string.Format("{0}://{1}{2}{3}", System.Web.HttpContext.Current.Request.Url.Scheme, System.Web.HttpContext.Current.Request.Url.Host, port1number, System.Web.HttpContext.Current.Request.ApplicationPath);
+                            HostName = string.Format("{0}://{1}{2}{3}", System.Web.HttpContext.Current.Request.Url.Scheme, System.Web.HttpContext.Current.Request.Url.Host, port1number, System.Web.VirtualPathUtility.AppendTrailingSlash(System.Web.HttpContext.Current.Request.ApplicationPath));
                         }
                         else
                         {
@@ -349,7 +349,7 @@ namespace EvlaVia.eForms
                         }
                         string PublicKeyE = System.Web.HttpUtility.UrlEncode(ModMain.EncryptString(eid, "1m22vvv5"));
                         string HostName = "";
-                        HostName = string.Format("{0}://{1}{2}{3}", System.Web.HttpContext.Current.Request.Url.Scheme, System.Web.HttpContext.Current.Request.Url.Host, port1number, System.Web.HttpContext.Current.Request.ApplicationPath);
+                        HostName = string.Format("{0}://{1}{2}{3}", System.Web.HttpContext.Current.Request.Url.Scheme, System.Web.HttpContext.Current.Request.Url.Host, port1number, System.Web.VirtualPathUtility.AppendTrailingSlash(System.Web.HttpContext.Current.Request.ApplicationPath));
 
                         PublicLink = HostName + "eForms/ReportView.aspx?id=" + PublicKeyE;
                         HtmlLinkCode = "<a href=\"" + HostName + "eForms/ReportView.aspx?id=" + PublicKeyE + "\" target=\"_blank\">" + Resources.eFormResources.A47 + "</a>";
