@@ -177,7 +177,7 @@ namespace e_Forms
 
                     if (sHostName == "-1" || sHostName == "" || sHostName == null)
                     {
-                        sHostName = string.Format("{0}://{1}{2}{3}", System.Web.HttpContext.Current.Request.Url.Scheme, System.Web.HttpContext.Current.Request.Url.Host, strPort, System.Web.HttpContext.Current.Request.ApplicationPath);
+                        sHostName = string.Format("{0}://{1}{2}{3}", System.Web.HttpContext.Current.Request.Url.Scheme, System.Web.HttpContext.Current.Request.Url.Host, strPort, System.Web.VirtualPathUtility.AppendTrailingSlash(System.Web.HttpContext.Current.Request.ApplicationPath));
                     }
                     else
                     {

@@ -114,7 +114,7 @@ namespace EvlaVia.eForms
                         string strRootPath = ObjclsSQLDBOperation.cmdExecuteScalar("SELECT TAGVAL FROM SERVERSETTINGS WHERE TAGNAME='WEBHOST'",false).ToString();
                         if (strRootPath == "-1" || strRootPath == "" || strRootPath == null)
                         {
-                            strRootPath = string.Format("{0}://{1}{2}{3}", HttpContext.Current.Request.Url.Scheme, HttpContext.Current.Request.Url.Host, strHTTPPortName, HttpContext.Current.Request.ApplicationPath);
+                            strRootPath = string.Format("{0}://{1}{2}{3}", HttpContext.Current.Request.Url.Scheme, HttpContext.Current.Request.Url.Host, strHTTPPortName, VirtualPathUtility.AppendTrailingSlash(HttpContext.Current.Request.ApplicationPath));
                         }
                         else
                         {
