@@ -2140,6 +2140,7 @@ namespace EvlaVia
                 }
 
                 System.Data.DataSet ds = (System.Data.DataSet)ViewState["DSFiles"];
+                System.Data.DataTable dtActive = dt.Copy();   // the panel's values: the active file keeps its unique ones
 
                 foreach (DataRow DR in ds.Tables["IMPORTFILES"].Rows)
                 {
@@ -2162,12 +2163,9 @@ namespace EvlaVia
                     }
                     else
                     {
-                        if (DR["FILEQUEUEID"].ToString() != ActiveFileQueueID)
+                        foreach (DataRow drclear in drUnique)
                         {
-                            foreach (DataRow drclear in drUnique)
-                            {
-                                drclear["PROPERTYVALUE"] = "";
-                            }
+                            drclear["PROPERTYVALUE"] = DR["FILEQUEUEID"].ToString() != ActiveFileQueueID ? "" : dtActive.Rows[dt.Rows.IndexOf(drclear)]["PROPERTYVALUE"];
                         }
                         foreach (DataRow drc in dr)
                         {
