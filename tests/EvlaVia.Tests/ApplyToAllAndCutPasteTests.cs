@@ -37,6 +37,27 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void ApplyToAllFromTheSecondFileKeepsItsUniqueValue()
+        {
+            // the profile Permit9473 of one unique text index, and three files: the second is clicked, given a permit number, Apply to all
+            Sql("INSERT INTO PROFILE (PROFILEID, PROFILENAME, PROFILEDESC) VALUES ('PF9473', 'Permit9473', 'Permits')");
+            Sql("INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE, PROPERTYDESC, UNIQUEVAL) VALUES ('PR9473', 'PermitNo9473', 'Text', 'Permit number', 1)");
+            Sql("INSERT INTO PROFILEPROPERTIES (PROFILEID, PROPERTYID, ORDERNO, REQUIREDFIELD, SEQUENCE) VALUES ('PF9473', 'PR9473', 1, 0, 1)");
+            Sql(Folder + "('FD09473000', 'Permits 9473', '0', GETDATE(), GETDATE(), 'UR0001', 1, 0, 'N')");
+            LoginToExplorer();
+            const string url = "ImportFileEx.aspx?FDID=FD09473000";
+            string form = Post(url, Get(url), "__EVENTARGUMENT", "AttachFiles##" + Upload("FileUpload.ashx", "a9473.txt", "A") + "♠" + Upload("FileUpload.ashx", "b9473.txt", "B") + "♠" + Upload("FileUpload.ashx", "c9473.txt", "C"));
+            form = Post(url, form, "__EVENTTARGET", "DDLProfiles", "DDLProfiles", "PF9473");
+            form = Post(url, form, "__EVENTARGUMENT", "SelectFile", "GrdAttachments$FocusedRow", "0", "DDLProfiles", "PF9473");
+            form = Post(url, form, "__EVENTARGUMENT", "SelectFile", "GrdAttachments$FocusedRow", "1", "DDLProfiles", "PF9473");
+            form = Post(url, form, "btnApplytoAll", "Apply to all", "DDLProfiles", "PF9473", "GrdProfileProps$ctl01$TxtPropValue", "P-9473");
+            Assert.Matches("value=\"P-9473\"[^>]*name=\"GrdProfileProps\\$ctl01\\$TxtPropValue\"", form);   // the panel shows the second file's value still
+            Post(url, form, "__EVENTARGUMENT", "ValidateProfileProperties", "DDLProfiles", "PF9473", "GrdProfileProps$ctl01$TxtPropValue", "P-9473");
+            Assert.Equal("P-9473", Sql("SELECT P.PROPERTYVALUE FROM CONTAINER C INNER JOIN FILEPROPERTIES P ON P.FILEID = C.FILEID AND P.PROPERTYID = 'PR9473' WHERE C.FILENAME = 'b9473.txt'"));
+            Assert.Equal(0, (int)Sql("SELECT COUNT(*) FROM CONTAINER C INNER JOIN FILEPROPERTIES P ON P.FILEID = C.FILEID AND P.PROPERTYID = 'PR9473' WHERE C.FILENAME <> 'b9473.txt' AND P.PROPERTYVALUE = 'P-9473'"));
+        }
+
+        [Fact]
         public void TwoFilesAndAFolderCutFromAFolderArePastedIntoAnother()
         {
             // a cabinet with the folders From 87 (two files and the folder Sub 87) and To 87
