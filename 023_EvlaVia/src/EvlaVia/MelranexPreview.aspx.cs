@@ -49,6 +49,7 @@ namespace EvlaVia
                     objFileStream.Seek(0, SeekOrigin.Begin);
                     objFileStream.Write(bytFileContent, 0, bytFileContent.Length);
                     objFileStream.Close();
+                    UploadingUtils.RemoveFileWithDelay(DirectoryPath, Server.MapPath("Temp/" + DirectoryPath + "/" + dtFileDetail.Rows[0]["FILENAME"].ToString()), 60);   // the preview host has fetched it by then
 
                     MyIframe.Attributes.Add("src", ConfigurationManager.AppSettings["PreviewHost"] + Request.Url.GetLeftPart(UriPartial.Authority) + Request.ApplicationPath.TrimEnd('/') + "/Temp/" + DirectoryPath + dtFileDetail.Rows[0]["FILENAME"].ToString() + "&embedded=true");     
                 }                
