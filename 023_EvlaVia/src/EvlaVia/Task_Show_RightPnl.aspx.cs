@@ -106,6 +106,7 @@ namespace EvlaVia
 
                 }
             }
+            objDB.closeConnection();
             ShowDocumentTasksPanel(PnlTasks_TxtFFIDs.Get("FFID").ToString());
         }
         protected void PnlTasks_BtnMark_Command(object sender, CommandEventArgs e)
