@@ -26,26 +26,26 @@ Public Class ucProxySettings
         Try
             'Read Setting from registry
 
-            If Not String.IsNullOrEmpty(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("PxSetting").ToString) Then
-                ' PxSetting holds the radio group index, and an empty value falls back to index 1.
+            If Not String.IsNullOrEmpty(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("PxSetting", "").ToString) Then
+                ' PxSetting holds the radio group index, and an empty or missing value falls back to index 1.
                 rdoproxyoption.SelectedIndex = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("PxSetting")
             Else
                 rdoproxyoption.SelectedIndex = 1
             End If
 
             ' The system proxy for a sample address supplies the host and port when PxIP or PxPort
-            ' is empty. When no proxy applies, GetProxy returns that address itself.
+            ' is empty or missing. When no proxy applies, GetProxy returns that address itself.
             Dim myProxy As Uri = System.Net.WebRequest.GetSystemWebProxy.GetProxy(New Uri("http://www.google.com"))
 
             ' IIf evaluates both branches, so both registry reads run even when the stored value
             ' is used.
-            txtProxyIP.Text = IIf(String.IsNullOrEmpty(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("PxIP").ToString), myProxy.Host, Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("PxIP").ToString)
-            txtPort.Text = IIf(String.IsNullOrEmpty(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("PxPort").ToString), myProxy.Port, Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("PxPort").ToString)
+            txtProxyIP.Text = IIf(String.IsNullOrEmpty(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("PxIP", "").ToString), myProxy.Host, Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("PxIP", "").ToString)
+            txtPort.Text = IIf(String.IsNullOrEmpty(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("PxPort", "").ToString), myProxy.Port, Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("PxPort", "").ToString)
 
-            txtUser.Text = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("PxUser").ToString
+            txtUser.Text = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("PxUser", "").ToString
 
-            ' An empty PxPwd means no password is stored, and only non-empty values are decrypted.
-            If Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("PxPwd").ToString <> "" Then
+            ' An empty or missing PxPwd means no password is stored, and only non-empty values are decrypted.
+            If Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("PxPwd", "").ToString <> "" Then
                 txtPassword.Text = DecryptString(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSB\Server").GetValue("PxPwd").ToString, "", False)
             Else
                 txtPassword.Text = ""
