@@ -288,6 +288,23 @@ Public Class OperationsTests
         f.Dispose()
     End Sub
 
+    ' Proxy settings opened before any were stored (a first run: no Px values): the system proxy option and its address.
+    <Fact>
+    Public Sub ProxySettingsWithNoStoredValuesShowTheSystemProxy()
+        Using key As RegistryKey = Registry.LocalMachine.OpenSubKey(ServerKey, True)
+            For Each v As String In {"PxSetting", "PxIP", "PxPort", "PxUser", "PxPwd"}
+                key.DeleteValue(v, False)
+            Next
+        End Using
+        Dim sys As Uri = Net.WebRequest.GetSystemWebProxy.GetProxy(New Uri("http://www.google.com"))
+        Using b As New Boxes, f As New Form
+            f.Controls.Add(New ucProxySettings)
+            f.Show()
+            Assert.Equal((1, sys.Host, CStr(sys.Port)), (C(Of RadioGroup)(f, "rdoproxyoption").SelectedIndex, C(Of TextEdit)(f, "txtProxyIP").Text, C(Of TextEdit)(f, "txtPort").Text))
+            Assert.Empty(b.Texts)
+        End Using
+    End Sub
+
     ' Full-text search: Disable and Enable switch the repository's full-text search through the SQL stand-in, the label
     ' telling its state; Rebuild rebuilds its catalog.
     <Fact>
