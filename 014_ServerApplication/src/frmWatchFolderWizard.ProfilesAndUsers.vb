@@ -128,9 +128,9 @@ Partial Friend Class frmWatchFolderWizard
 
     Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelete.Click
         Try
-            ' The focused row handle is used directly as the table row index. This picks the right
-            ' row only while the grid shows rows in table order.
-            If gvProperty.SelectedRowsCount > 0 Then dsProperty.Tables(0).Rows.RemoveAt(gvProperty.FocusedRowHandle)
+            ' The focused row handle is turned into its table row index, so the row removed is the
+            ' one shown focused however the grid is sorted or filtered.
+            If gvProperty.SelectedRowsCount > 0 Then dsProperty.Tables(0).Rows.RemoveAt(gvProperty.GetDataSourceRowIndex(gvProperty.FocusedRowHandle))
         Catch ex As Exception
             WriteLogServer(ex.ToString)
             If ModMain.show_error Then MessageBox.Show(ex.ToString)
