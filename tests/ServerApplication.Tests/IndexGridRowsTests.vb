@@ -47,6 +47,40 @@ Public Class IndexGridRowsTests
         Assert.Equal({"scrolled 0", "PROPERTYNAME=Subject,To", "PROPERTYVALUE=v0,v1"}, shown)
     End Sub
 
+    ' Watch folder wizard, Add, Subject and To ticked, OK, the Index column sorted Z-A, the first row shown (To) picked
+    ' and Delete: To is gone, Subject stays.
+    <Fact>
+    Public Sub DeleteInASortedIndexGridRemovesThePickedRow()
+        Dim source As String = Path.Combine(Path.GetTempPath(), "w" & Guid.NewGuid.ToString("N").Substring(0, 8))
+        Directory.CreateDirectory(source)
+        Dim f As frmServer = Open("frmServer_trvLeft_Node9")
+        Dim left As New List(Of String)
+        Using b As New Boxes(Sub(d)
+                                 Boxes.Find(Of TextEdit)(d, "txtName").Text = Path.GetFileName(source)
+                                 Boxes.Find(Of TextEdit)(d, "txtwatchfolderpath").Text = source
+                                 Boxes.Find(Of RadioGroup)(d, "RbtnDestOpt").SelectedIndex = 0
+                                 Click(d, "btnNext")
+                                 Click(d, "btnAdd")
+                                 Dim gv As GridView = View(d, "grdProperty")
+                                 gv.Columns("PROPERTYNAME").SortOrder = DevExpress.Data.ColumnSortOrder.Descending
+                                 ClickCell(gv.GridControl, 0, "PROPERTYNAME")
+                                 left.Add(CStr(gv.GetFocusedRowCellValue("PROPERTYNAME")))
+                                 Click(d, "btnDelete")
+                                 left.AddRange(Rows(gv, "PROPERTYNAME"))
+                                 d.Close()
+                             End Sub, DialogResult.Yes)
+            b.On(Of frmPropertySelect)(Sub(d)
+                                           For Each n As TreeNode In Boxes.Find(Of TreeView)(d, "trvProperty").Nodes.Cast(Of TreeNode).Where(Function(x) x.Text = "Subject" OrElse x.Text = "To")
+                                               n.Checked = True
+                                           Next
+                                           Click(d, "btnOk")
+                                       End Sub)
+            Click(f, "cmdNewWatchFolder")
+        End Using
+        f.Dispose()
+        Assert.Equal({"To", "Subject"}, left)
+    End Sub
+
     ' Watch folder wizard, Add, Subject (a TEXT index) ticked, OK: the index grid handed to check, then the wizard closed.
     Private Shared Sub OnSubjectRow(ByVal check As Action(Of GridView))
         Dim source As String = Path.Combine(Path.GetTempPath(), "w" & Guid.NewGuid.ToString("N").Substring(0, 8))
