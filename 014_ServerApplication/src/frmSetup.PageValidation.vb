@@ -384,7 +384,7 @@ Partial Public Class frmSetup
                     Return False
                 End If
                 'check empty for -15853
-                If ledatabase.Properties.ReadOnly Then
+                If ledatabase.Properties.ReadOnly OrElse ledatabase.EditValue.ToString().Trim() = "" Then
                     XtraMessageBox.Show(Message("SE17"), strDVTitleServer, MessageBoxButtons.OK)
                     Return False
                 End If

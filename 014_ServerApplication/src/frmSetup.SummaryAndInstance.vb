@@ -178,7 +178,7 @@ Partial Public Class frmSetup
                     ' Events are locked while the data source, value and members change, so
                     ' handlers do not fire on a half-configured editor.
                     ledatabase.Properties.LockEvents()
-                    ledatabase.EditValue = "name"
+                    ledatabase.EditValue = ""
                     ledatabase.Properties.DisplayMember = "name"
                     ledatabase.Properties.ValueMember = "name"
                     ledatabase.Properties.ReadOnly = False
