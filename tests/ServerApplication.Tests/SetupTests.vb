@@ -137,6 +137,33 @@ Public Class SetupTests
         End Using
     End Sub
 
+    ' The password verified on an existing instance and Next with no database picked from the list: refused with "Please
+    ' select a database.", on the same page.
+    <Fact>
+    Public Sub NextWithNoDatabasePickedAsksForOne()
+        Dim f As New frmSetup
+        f.Show()
+        Application.DoEvents()
+        Try
+            Using b As New Boxes
+                Boxes.Find(Of RadioGroup)(f, "rgdatabaseExistInstance").SelectedIndex = 0
+                Boxes.Find(Of TextEdit)(f, "txtInstanceName").Text = "127.0.0.1\MELRANEX," & SqlServerFixture.Port
+                Boxes.Find(Of TextEdit)(f, "txtpwd").Text = "x"
+                Boxes.Find(Of TextEdit)(f, "txtDBUser").Text = "sa"
+                Boxes.Find(Of HyperLinkEdit)(f, "hyVerifyPwd").ShowBrowser()
+                Boxes.Find(Of TextEdit)(f, "txtDOCSSApwd").Text = "Admin#2024x"
+                Boxes.Find(Of TextEdit)(f, "txtReDOCSSApwd").Text = "Admin#2024x"
+                Dim wizard As DevExpress.XtraWizard.WizardControl = Boxes.Find(Of DevExpress.XtraWizard.WizardControl)(f, "setupWC")
+                Dim page As Object = wizard.SelectedPage
+                Press(f, "Next >")
+                Assert.Contains(New Resources.ResourceManager("Server_Application.messages", GetType(frmSetup).Assembly).GetString("SE17"), b.Texts)
+                Assert.Same(page, wizard.SelectedPage)
+            End Using
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
     ' The backup page validated with a network location, then with a local one: no network flag is left (setup reads
     ' its presence as a network backup).
     <Fact>
