@@ -628,8 +628,8 @@ Namespace EmailJobConfig
         ''' <summary>
         ''' Loads one job from three result sets. Table 0 holds the schedule and criteria, table 1
         ''' the sender, recipients, subject and body, and table 2 one row per attachment. Only the
-        ''' first row of tables 0 and 1 is read. Errors are logged and swallowed, not rethrown, so
-        ''' an unknown id or a null column leaves the object partly filled.
+        ''' first row of tables 0 and 1 is read. Errors are logged and rethrown, so an unknown id or a
+        ''' null column stops the caller instead of leaving it a partly filled job.
         ''' </summary>
         Public Sub GetDetails(JobId As Integer) Implements IEmailJobConfig.GetDetails
             Dim ds As DataSet = New DataSet
@@ -707,6 +707,7 @@ Namespace EmailJobConfig
                 If show_error Then
                     MessageBox.Show(ex.ToString())
                 End If
+                Throw
             Finally
                 ds.Dispose()
                 Field = Nothing
