@@ -355,8 +355,8 @@ Public Class EmailJobConfig
         End Try
     End Function
     ''' <summary>
-    ''' Errors are logged, not rethrown. A failed load leaves the object partly filled from whatever
-    ''' was read before the failure.
+    ''' Errors are logged and rethrown, so a failed load does not leave the caller an object partly
+    ''' filled from whatever was read before the failure.
     ''' </summary>
     Public Sub GetDetails(ByVal JobId As Integer) Implements IEmailJobConfig.GetDetails
         Dim ds As New DataSet
@@ -444,6 +444,7 @@ Public Class EmailJobConfig
             ElseIf _controlUseAt = UseAt.Server Then
                 WriteLogError(ModMain.LogLocation.ServerLog, ex)
             End If
+            Throw
         Finally
             ' ds is created before the Try, so it is never Nothing here and is disposed on both
             ' the success and error paths.

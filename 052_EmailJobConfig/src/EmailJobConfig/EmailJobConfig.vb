@@ -323,8 +323,8 @@ Public Class EmailJobConfig
 
     ''' <summary>
     ''' GET_EMAILCONFIGURATION returns three tables: job settings, template, and attachment rows.
-    ''' Row 0 of the first two must exist. Otherwise the exception is only logged and the properties
-    ''' stay partly filled.
+    ''' Row 0 of the first two must exist. Otherwise the exception is logged and rethrown, so the
+    ''' caller does not go on with partly filled properties.
     ''' </summary>
     Public Sub GetDetails(ByVal JobId As Integer) Implements IEmailJobConfig.GetDetails
 
@@ -413,6 +413,7 @@ Public Class EmailJobConfig
             If show_error Then
                 MessageBox.Show(ex.ToString())
             End If
+            Throw
         Finally
             ds.Dispose()
             sqlFields = Nothing
