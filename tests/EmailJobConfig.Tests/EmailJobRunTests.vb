@@ -74,6 +74,15 @@ Public Class EmailJobRunTests
         Return SqlServerFixture.Mail.Received().Except(before).ToArray()
     End Function
 
+    ' A job id with no row (the job deleted, its task left): loading it fails instead of handing back a partly filled job.
+    <Fact>
+    Public Sub LoadingAJobWithNoRowFails()
+        obveFen.MainModule.objDB = New clsSQLDBOperation(SqlServerFixture.ConnectionString)
+        Using New Boxes
+            Assert.ThrowsAny(Of Exception)(Sub() Call New obveFen.EmailJobConfig.EmailJobConfig().GetDetails(9474001))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub RunSendsTheDueFileWithItselfAttachedAndLogsIt()
         Job(1, True, False, Nothing)
