@@ -55,7 +55,7 @@ Partial Public Class ProfileProperty
             dsFl_Prof.Tables("PROPERTIES").AcceptChanges()
 
             Dim strPropVl = From n In dsFl_Prof.Tables("FILEDETAILS")
-                          Where n("DOCID") = destDocid
+                          Where n("DOCID") = srcdocid
                           Select n("PROFILEID")
 
             ' strProfId keeps the PROFILEID of the last matching row; with no match it keeps the
