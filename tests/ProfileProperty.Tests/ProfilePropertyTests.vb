@@ -120,6 +120,22 @@ Public Class ProfilePropertyTests
         Assert.Equal({"INV-0002", ""}, props.Select("DOCID='/tmp/9466002.pdf'").Select(Function(r) r("PROPERTYVALUE").ToString).ToArray)
     End Sub
 
+    ' The second document was kept with another profile; the copy gives it the first one's profile with its indexes.
+    <Fact>
+    Public Sub CopyingTheIndexesOfOneDocumentCopiesItsProfile()
+        Dim p As PP = Open("FL00000002")
+        p.createDSFl_prof()
+        Using b As New Boxes
+            p.setFiledetailsprofiledata("/tmp/9475001.pdf", "9475001.pdf")
+            p.setFiledetailsprofiledata("/tmp/9475002.pdf", "9475002.pdf")
+            Dim details As DataTable = p.dsFl_Prof.Tables("FILEDETAILS")
+            details.Select("DOCID='/tmp/9475002.pdf'")(0)("PROFILEID") = "PF0144"
+            p.copyProfiledata("/tmp/9475001.pdf", "/tmp/9475002.pdf")
+            Assert.Empty(b.Texts)
+            Assert.Equal("PF0002", details.Select("DOCID='/tmp/9475002.pdf'")(0)("PROFILEID"))
+        End Using
+    End Sub
+
     ' The import dialog (009) shows a document's kept indexes again when it is clicked, also while no profile is picked.
     <Fact>
     Public Sub ShowsTheKeptIndexesOfADocumentWhileNoProfileIsPicked()
