@@ -432,10 +432,10 @@ namespace WebManager
         #region "Function"       
       
         /// <summary>
-        /// Replaces every PROPERTYID that occurs in txt with its &lt;&lt;PROPERTYNAME&gt;&gt;. Rows
-        /// are applied in table order, so an earlier ID is replaced first. For example, with ID "7"
-        /// named "Dept", "A7" becomes "A&lt;&lt;Dept&gt;&gt;". An empty txt returns "" without
-        /// reading the table.
+        /// Replaces every PROPERTYID that occurs in txt with its &lt;&lt;PROPERTYNAME&gt;&gt;. Longer
+        /// IDs are replaced first, so an ID that is part of another cannot break it up. For example,
+        /// with ID "7" named "Dept", "A7" becomes "A&lt;&lt;Dept&gt;&gt;". An empty txt returns ""
+        /// without reading the table.
         /// </summary>
         private string Convert_PropID_NAME(string txt,DataTable dtIndex)
         {
@@ -444,11 +444,13 @@ namespace WebManager
                 return "";
             }
 
-            for (int i = 0; i < dtIndex.Rows.Count; i++)
+            DataRow[] rows = dtIndex.Select();
+            Array.Sort(rows, (a, b) => b["PROPERTYID"].ToString().Length.CompareTo(a["PROPERTYID"].ToString().Length));
+            for (int i = 0; i < rows.Length; i++)
             {
-                if (txt.Contains(dtIndex.Rows[i]["PROPERTYID"].ToString()))
+                if (txt.Contains(rows[i]["PROPERTYID"].ToString()))
                 {
-                    txt = txt.Replace(dtIndex.Rows[i]["PROPERTYID"].ToString(), "<<" + dtIndex.Rows[i]["PROPERTYNAME"].ToString() + ">>");
+                    txt = txt.Replace(rows[i]["PROPERTYID"].ToString(), "<<" + rows[i]["PROPERTYNAME"].ToString() + ">>");
                 }
             }
             return txt;
