@@ -237,6 +237,17 @@ namespace WebManager.Tests
         }
 
         [Fact]
+        public void A_stored_watermark_shows_each_index_name_when_one_id_begins_another()
+        {
+            var dtIndex = new System.Data.DataTable();
+            dtIndex.Columns.Add("PROPERTYID"); dtIndex.Columns.Add("PROPERTYNAME");
+            dtIndex.Rows.Add("P947", "Dept"); dtIndex.Rows.Add("P9476", "Region");
+            var f = Open();
+            try { Assert.Equal("<<Region>> <<Dept>>", R.Call(f, "Convert_PropID_NAME", "P9476 P947", dtIndex)); }
+            finally { f.Close(); }
+        }
+
+        [Fact]
         public void A_named_login_background_colour_is_saved()
         {
             string xml = Path.Combine(Directory.CreateDirectory(Path.Combine(fx.AppDir, "images")).FullName, "Background.xml");
