@@ -449,11 +449,14 @@ namespace EvlaVia
                 return "";
             }
             DataTable dt = (DataTable)Session["dtIndex"];
-            for (int i = 0; i < dt.Rows.Count; i++)
+            // Longer ids are replaced first, so an id that is part of another cannot break it up.
+            DataRow[] rows = dt.Select();
+            Array.Sort(rows, (a, b) => b["PROPERTYID"].ToString().Length.CompareTo(a["PROPERTYID"].ToString().Length));
+            for (int i = 0; i < rows.Length; i++)
             {
-                if (txt.Contains(dt.Rows[i]["PROPERTYID"].ToString()))
+                if (txt.Contains(rows[i]["PROPERTYID"].ToString()))
                 {
-                    txt = txt.Replace(dt.Rows[i]["PROPERTYID"].ToString(), "<<" + dt.Rows[i]["PROPERTYNAME"].ToString() + ">>");
+                    txt = txt.Replace(rows[i]["PROPERTYID"].ToString(), "<<" + rows[i]["PROPERTYNAME"].ToString() + ">>");
                 }
             }
             return txt;
