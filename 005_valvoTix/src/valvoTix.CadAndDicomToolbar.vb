@@ -397,9 +397,10 @@ Partial Public Class valvoTix
 
             ' A zero image handle means no DICOM image is loaded, so nothing is drawn.
             If IsDicomFile AndAlso m_main_Img <> 0 Then
-                ' The overlay falls back to the image's default width and level when not in
-                ' levelling mode, or before any width is set (m_ww = 0).
-                If m_mouseMode = MouseMode.MouseModeDefault Or m_ww = 0 Then
+                ' The overlay falls back to the image's default width and level before any width
+                ' is set (m_ww = 0). A level set in levelling mode stays on the image after the
+                ' mode is turned off, so the overlay keeps showing it.
+                If m_ww = 0 Then
                     m_ww = CInt(oGdPictureImaging.DicomGetDefaultWindowWidth(m_main_Img))
                     m_wl = CInt(oGdPictureImaging.DicomGetDefaultWindowLevel(m_main_Img))
                 End If
