@@ -293,6 +293,29 @@ namespace EvlaVia.Tests
         }
 
         [Fact]
+        public void TheShareWindowNamesEachIndexOfTheStoredWatermarkWhenOneIdBeginsAnother()
+        {
+            foreach (string sql in new[] { "INSERT INTO PROFILE (PROFILEID, PROFILENAME) VALUES ('PF9476', 'Watermark 9476')",
+                "INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE) VALUES ('P947', 'Dept 9476', 'TEXT')",
+                "INSERT INTO PROPERTIES (PROPERTYID, PROPERTYNAME, DATATYPE) VALUES ('P9476', 'Region 9476', 'TEXT')",
+                "INSERT INTO PROFILEPROPERTIES (PROFILEID, PROPERTYID, SEQUENCE) VALUES ('PF9476', 'P947', 1)",
+                "INSERT INTO PROFILEPROPERTIES (PROFILEID, PROPERTYID, SEQUENCE) VALUES ('PF9476', 'P9476', 2)",
+                "INSERT INTO SERVERSETTINGS (TAGNAME, TAGVAL) VALUES ('WATERMARKTEXT', 'P9476 P947')" }) Sql(sql);
+            try
+            {
+                LoginToExplorer();
+                Assert.Contains("WATERMARKTEXT_FIXED&quot;:&quot;\\u003c\\u003cRegion 9476\\u003e\\u003e \\u003c\\u003cDept 9476\\u003e\\u003e&quot;", http.GetStringAsync(site.Url + "CreateSharedLink.aspx?MODE=N&FFID=FL00000001").Result);
+            }
+            finally
+            {
+                Sql("DELETE FROM SERVERSETTINGS WHERE TAGNAME = 'WATERMARKTEXT'");
+                Sql("DELETE FROM PROFILEPROPERTIES WHERE PROFILEID = 'PF9476'");
+                Sql("DELETE FROM PROPERTIES WHERE PROPERTYID IN ('P947', 'P9476')");
+                Sql("DELETE FROM PROFILE WHERE PROFILEID = 'PF9476'");
+            }
+        }
+
+        [Fact]
         public void APublicLinksPasswordPromptChecksThePasswordWithoutShowingIt()
         {
             Sql("INSERT INTO CONTAINER (FILEID, FILENAME, FILEDESC, FOLDERID, FILECREATEDDATE, FILEMODIFIEDDATE, OWNERID, FILESIZE, VERSIONS, PAGECOUNT, DOCUMENT, FILEDELETEFLAG) VALUES ('FL00144005', 'g1lease.txt', 'G1 lease', 'FD00000001', GETDATE(), GETDATE(), 'UR0001', 5, 1, 1, 0x6C65617365, 'N')");
