@@ -68,32 +68,17 @@ Public Class UpdaterStartTests
         End Try
     End Sub
 
-    ' Runs the 11.0 eForm upgrade on one form of the given markup and returns the markup it stores.
-    Private Function UpgradedForm(ByVal formData As String) As String
-        SqlServerFixture.Scalar("INSERT INTO WEBEFORM_MASTER (EFORMID, NAME, FORMDATA) VALUES ('9466002', 'Survey 9466', @p0)", System.Net.WebUtility.HtmlEncode(formData))
+    ' Runs the 11.0 eForm upgrade on one form of the given markup and rules and returns the column asked for as it stores it.
+    Private Function Upgraded(ByVal column As String, ByVal formData As String, ByVal ruleData As String) As String
+        SqlServerFixture.Scalar("INSERT INTO WEBEFORM_MASTER (EFORMID, NAME, FORMDATA, RULEDATA) VALUES ('9466002', 'Survey 9466', @p0, @p1)", System.Net.WebUtility.HtmlEncode(formData), System.Net.WebUtility.HtmlEncode(ruleData))
         Dim conn As New SqlConnection(SqlServerFixture.ConnectionString)
         conn.Open()
         M.GetField("conn").SetValue(Nothing, conn)
         Try
             Assert.True(CBool(M.GetMethod("EformUpdater").Invoke(Nothing, {"11.0"})))
-            Return System.Net.WebUtility.HtmlDecode(CStr(SqlServerFixture.Scalar("SELECT FORMDATA FROM WEBEFORM_MASTER WHERE EFORMID = '9466002'")))
+            Return System.Net.WebUtility.HtmlDecode(CStr(SqlServerFixture.Scalar("SELECT " & column & " FROM WEBEFORM_MASTER WHERE EFORMID = '9466002'")))
         Finally
             SqlServerFixture.Scalar("DELETE FROM WEBEFORM_MASTER WHERE EFORMID = '9466002'")
-            conn.Close()
-        End Try
-    End Function
-
-    ' Runs the 11.0 eForm upgrade on one form of the given rules and returns the rules it stores.
-    Private Function UpgradedRules(ByVal ruleData As String) As String
-        SqlServerFixture.Scalar("INSERT INTO WEBEFORM_MASTER (EFORMID, NAME, FORMDATA, RULEDATA) VALUES ('9471001', 'Rules 9471', '<div>form</div>', @p0)", System.Net.WebUtility.HtmlEncode(ruleData))
-        Dim conn As New SqlConnection(SqlServerFixture.ConnectionString)
-        conn.Open()
-        M.GetField("conn").SetValue(Nothing, conn)
-        Try
-            Assert.True(CBool(M.GetMethod("EformUpdater").Invoke(Nothing, {"11.0"})))
-            Return System.Net.WebUtility.HtmlDecode(CStr(SqlServerFixture.Scalar("SELECT RULEDATA FROM WEBEFORM_MASTER WHERE EFORMID = '9471001'")))
-        Finally
-            SqlServerFixture.Scalar("DELETE FROM WEBEFORM_MASTER WHERE EFORMID = '9471001'")
             conn.Close()
         End Try
     End Function
@@ -103,7 +88,7 @@ Public Class UpdaterStartTests
     Public Sub EformUpgradeKeepsTheLabelsOfACheckBoxGroup()
         Dim box As String = "<label class=""checkbox""><input type=""checkbox"" id=""idCheckboxOpt_{0}"" value=""{1}""><i></i>{2}</label>"
         Assert.Equal("<div>" & String.Format(box, 1, "Red", "Red") & String.Format(box, 2, "Blue", "Blue") & "</div>",
-                     UpgradedForm("<div>" & String.Format(box, 1, 1, "Red") & String.Format(box, 2, 2, "Blue") & "</div>"))
+                     Upgraded("FORMDATA", "<div>" & String.Format(box, 1, 1, "Red") & String.Format(box, 2, 2, "Blue") & "</div>", ""))
     End Sub
 
     ' Two radio groups with labelled fields between them: each option's value becomes its label's text, and the labels
@@ -113,14 +98,14 @@ Public Class UpdaterStartTests
         Dim radio As String = "<div><label class=""radio""><input type=""radio"" id=""idRadioOpt_{0}"" value=""{1}""><i></i>{2}</label></div>"
         Dim between As String = "<label>Name</label><input type=""text"" /><label>Age</label>"
         Assert.Equal(String.Format(radio, 1, "Yes", "Yes") & between & String.Format(radio, 2, "No", "No"),
-                     UpgradedForm(String.Format(radio, 1, 1, "Yes") & between & String.Format(radio, 2, 2, "No")))
+                     Upgraded("FORMDATA", String.Format(radio, 1, 1, "Yes") & between & String.Format(radio, 2, 2, "No"), ""))
     End Sub
 
     ' A rule of two actions: each action's "Set value of" block takes that action's number in its element ids.
     <Fact>
     Public Sub EformUpgradeNumbersTheSetValueBlockOfEachActionOfARule()
         Dim action As String = "<div><div><select id=""idApplyActionTo_{0}""></select></div></div>"
-        Dim rules As String = UpgradedRules("<div>" & String.Format(action, 2) & String.Format(action, 3) & "</div>")
+        Dim rules As String = Upgraded("RULEDATA", "<div>form</div>", "<div>" & String.Format(action, 2) & String.Format(action, 3) & "</div>")
         Assert.Equal({"2", "3"}, Text.RegularExpressions.Regex.Matches(rules, "id=""idSetValue_(\d+)""").Cast(Of Text.RegularExpressions.Match).Select(Function(m) m.Groups(1).Value))
     End Sub
 
@@ -128,7 +113,7 @@ Public Class UpdaterStartTests
     <Fact>
     Public Sub EformUpgradeKeepsTheLabelOfARuleAction()
         Dim action As String = "<div><div><label for=""idApplyActionTo_2"">Apply to</label><select id=""idApplyActionTo_2""></select></div></div>"
-        Assert.StartsWith(action & "<br /><br />", UpgradedRules(action))
+        Assert.StartsWith(action & "<br /><br />", Upgraded("RULEDATA", "<div>form</div>", action))
     End Sub
 
     ' An update resumed at its last step moves each file kept under Docs (its folders' ids, then its own) into the
