@@ -14,36 +14,17 @@ Public Class IndexGridRowsTests
     ' column stays in view (the table is not scrolled past it).
     <Fact>
     Public Sub TheIndexColumnStaysAsValuesAreTyped()
-        Dim source As String = Path.Combine(Path.GetTempPath(), "w" & Guid.NewGuid.ToString("N").Substring(0, 8))
-        Directory.CreateDirectory(source)
-        Dim f As frmServer = Open("frmServer_trvLeft_Node9")
         Dim shown As New List(Of String)
-        Using b As New Boxes(Sub(d)
-                                 Boxes.Find(Of TextEdit)(d, "txtName").Text = Path.GetFileName(source)
-                                 Boxes.Find(Of TextEdit)(d, "txtwatchfolderpath").Text = source
-                                 Boxes.Find(Of RadioGroup)(d, "RbtnDestOpt").SelectedIndex = 0
-                                 Click(d, "btnNext")
-                                 Click(d, "btnAdd")
-                                 Dim gv As GridView = View(d, "grdProperty")
-                                 Dim gd As DataGridView = Boxes.Find(Of DevExpress.XtraGrid.GridControl)(d, "grdProperty").Controls.OfType(Of DataGridView)().First
-                                 For i As Integer = 0 To gv.RowCount - 1
-                                     ClickCell(gv.GridControl, i, "PROPERTYVALUE")
-                                     gv.ActiveEditor.Text = "v" & i
-                                     Raise(gv.ActiveEditor, "OnKeyDown", New KeyEventArgs(Keys.Enter))
-                                 Next
-                                 shown.Add("scrolled " & gd.HorizontalScrollingOffset)
-                                 shown.AddRange(gd.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Select(Function(c) c.DataPropertyName & "=" & String.Join(",", Rows(gv, c.DataPropertyName))))
-                                 d.Close()
-                             End Sub, DialogResult.Yes)
-            b.On(Of frmPropertySelect)(Sub(d)
-                                           For Each n As TreeNode In Boxes.Find(Of TreeView)(d, "trvProperty").Nodes.Cast(Of TreeNode).Where(Function(x) x.Text = "Subject" OrElse x.Text = "To")
-                                               n.Checked = True
+        OnIndexRows({"Subject", "To"}, Sub(gv)
+                                           Dim gd As DataGridView = gv.GridControl.Controls.OfType(Of DataGridView)().First
+                                           For i As Integer = 0 To gv.RowCount - 1
+                                               ClickCell(gv.GridControl, i, "PROPERTYVALUE")
+                                               gv.ActiveEditor.Text = "v" & i
+                                               Raise(gv.ActiveEditor, "OnKeyDown", New KeyEventArgs(Keys.Enter))
                                            Next
-                                           Click(d, "btnOk")
+                                           shown.Add("scrolled " & gd.HorizontalScrollingOffset)
+                                           shown.AddRange(gd.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Select(Function(c) c.DataPropertyName & "=" & String.Join(",", Rows(gv, c.DataPropertyName))))
                                        End Sub)
-            Click(f, "cmdNewWatchFolder")
-        End Using
-        f.Dispose()
         Assert.Equal({"scrolled 0", "PROPERTYNAME=Subject,To", "PROPERTYVALUE=v0,v1"}, shown)
     End Sub
 
@@ -51,38 +32,20 @@ Public Class IndexGridRowsTests
     ' and Delete: To is gone, Subject stays.
     <Fact>
     Public Sub DeleteInASortedIndexGridRemovesThePickedRow()
-        Dim source As String = Path.Combine(Path.GetTempPath(), "w" & Guid.NewGuid.ToString("N").Substring(0, 8))
-        Directory.CreateDirectory(source)
-        Dim f As frmServer = Open("frmServer_trvLeft_Node9")
         Dim left As New List(Of String)
-        Using b As New Boxes(Sub(d)
-                                 Boxes.Find(Of TextEdit)(d, "txtName").Text = Path.GetFileName(source)
-                                 Boxes.Find(Of TextEdit)(d, "txtwatchfolderpath").Text = source
-                                 Boxes.Find(Of RadioGroup)(d, "RbtnDestOpt").SelectedIndex = 0
-                                 Click(d, "btnNext")
-                                 Click(d, "btnAdd")
-                                 Dim gv As GridView = View(d, "grdProperty")
-                                 gv.Columns("PROPERTYNAME").SortOrder = DevExpress.Data.ColumnSortOrder.Descending
-                                 ClickCell(gv.GridControl, 0, "PROPERTYNAME")
-                                 left.Add(CStr(gv.GetFocusedRowCellValue("PROPERTYNAME")))
-                                 Click(d, "btnDelete")
-                                 left.AddRange(Rows(gv, "PROPERTYNAME"))
-                                 d.Close()
-                             End Sub, DialogResult.Yes)
-            b.On(Of frmPropertySelect)(Sub(d)
-                                           For Each n As TreeNode In Boxes.Find(Of TreeView)(d, "trvProperty").Nodes.Cast(Of TreeNode).Where(Function(x) x.Text = "Subject" OrElse x.Text = "To")
-                                               n.Checked = True
-                                           Next
-                                           Click(d, "btnOk")
+        OnIndexRows({"Subject", "To"}, Sub(gv)
+                                           gv.Columns("PROPERTYNAME").SortOrder = DevExpress.Data.ColumnSortOrder.Descending
+                                           ClickCell(gv.GridControl, 0, "PROPERTYNAME")
+                                           left.Add(CStr(gv.GetFocusedRowCellValue("PROPERTYNAME")))
+                                           Click(gv.GridControl.FindForm(), "btnDelete")
+                                           left.AddRange(Rows(gv, "PROPERTYNAME"))
                                        End Sub)
-            Click(f, "cmdNewWatchFolder")
-        End Using
-        f.Dispose()
         Assert.Equal({"To", "Subject"}, left)
     End Sub
 
-    ' Watch folder wizard, Add, Subject (a TEXT index) ticked, OK: the index grid handed to check, then the wizard closed.
-    Private Shared Sub OnSubjectRow(ByVal check As Action(Of GridView))
+    ' Watch folder wizard, Add, the named indexes (Subject is a TEXT index) ticked, OK: the index grid handed to check, then
+    ' the wizard closed.
+    Private Shared Sub OnIndexRows(ByVal names As String(), ByVal check As Action(Of GridView))
         Dim source As String = Path.Combine(Path.GetTempPath(), "w" & Guid.NewGuid.ToString("N").Substring(0, 8))
         Directory.CreateDirectory(source)
         Dim f As frmServer = Open("frmServer_trvLeft_Node9")
@@ -96,7 +59,9 @@ Public Class IndexGridRowsTests
                                  d.Close()
                              End Sub, DialogResult.Yes)
             b.On(Of frmPropertySelect)(Sub(d)
-                                           Boxes.Find(Of TreeView)(d, "trvProperty").Nodes.Cast(Of TreeNode).First(Function(x) x.Text = "Subject").Checked = True
+                                           For Each n As TreeNode In Boxes.Find(Of TreeView)(d, "trvProperty").Nodes.Cast(Of TreeNode).Where(Function(x) names.Contains(x.Text))
+                                               n.Checked = True
+                                           Next
                                            Click(d, "btnOk")
                                        End Sub)
             Click(f, "cmdNewWatchFolder")
@@ -115,7 +80,7 @@ Public Class IndexGridRowsTests
     <Fact>
     Public Sub ANewTextValueIsListedOnce()
         Dim listed As New List(Of String)
-        OnSubjectRow(Sub(gv)
+        OnIndexRows({"Subject"}, Sub(gv)
                          TypeValue(gv, "Alpha 9463001")
                          ClickCell(gv.GridControl, 0, "PROPERTYVALUE")
                          Dim t As DataTable = CType(CType(gv.ActiveEditor, LookUpEdit).Properties.DataSource, DataTable)
@@ -129,7 +94,7 @@ Public Class IndexGridRowsTests
     <Fact>
     Public Sub ANewTextValueIsTheBoxsValue()
         Dim values As New List(Of String)
-        OnSubjectRow(Sub(gv)
+        OnIndexRows({"Subject"}, Sub(gv)
                          ClickCell(gv.GridControl, 0, "PROPERTYVALUE")
                          Dim ed As LookUpEdit = CType(gv.ActiveEditor, LookUpEdit)
                          AddHandler ed.EditValueChanged, Sub(s, e) values.Add(If(ed.EditValue Is Nothing, "", ed.EditValue.GetType().Name & ":" & ed.EditValue.ToString))
