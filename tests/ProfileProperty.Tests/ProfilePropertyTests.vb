@@ -101,8 +101,8 @@ Public Class ProfilePropertyTests
         Assert.Equal({"INV-0002", ""}, copied.Select(Function(r) r("PROPERTYVALUE").ToString).ToArray)
     End Sub
 
-    ' Three documents kept in the import dialog's data; copying the first one's indexes to the second leaves the third's
-    ' as they were, and the second holds the copy once.
+    ' Three documents kept in the import dialog's data, the second with another profile; copying the first one's indexes
+    ' to the second leaves the third's as they were, and the second holds the copy once, under the first one's profile.
     <Fact>
     Public Sub CopyingTheIndexesOfOneDocumentKeepsThoseOfTheOthers()
         Dim p As PP = Open("FL00000002")
@@ -112,28 +112,14 @@ Public Class ProfilePropertyTests
             p.setFiledetailsprofiledata("/tmp/9466002.pdf", "9466002.pdf")
             p.gvProfile.SetRowCellValue(1, "PROPERTYVALUE", "Acme9466")
             p.setFiledetailsprofiledata("/tmp/9466003.pdf", "9466003.pdf")
+            p.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='/tmp/9466002.pdf'")(0)("PROFILEID") = "PF0144"
             p.copyProfiledata("/tmp/9466001.pdf", "/tmp/9466002.pdf")
             Assert.Empty(b.Texts)
         End Using
+        Assert.Equal("PF0002", p.dsFl_Prof.Tables("FILEDETAILS").Select("DOCID='/tmp/9466002.pdf'")(0)("PROFILEID"))
         Dim props As DataTable = p.dsFl_Prof.Tables("PROPERTIES")
         Assert.Equal({"INV-0002", "Acme9466"}, props.Select("DOCID='/tmp/9466003.pdf'").Select(Function(r) r("PROPERTYVALUE").ToString).ToArray)
         Assert.Equal({"INV-0002", ""}, props.Select("DOCID='/tmp/9466002.pdf'").Select(Function(r) r("PROPERTYVALUE").ToString).ToArray)
-    End Sub
-
-    ' The second document was kept with another profile; the copy gives it the first one's profile with its indexes.
-    <Fact>
-    Public Sub CopyingTheIndexesOfOneDocumentCopiesItsProfile()
-        Dim p As PP = Open("FL00000002")
-        p.createDSFl_prof()
-        Using b As New Boxes
-            p.setFiledetailsprofiledata("/tmp/9475001.pdf", "9475001.pdf")
-            p.setFiledetailsprofiledata("/tmp/9475002.pdf", "9475002.pdf")
-            Dim details As DataTable = p.dsFl_Prof.Tables("FILEDETAILS")
-            details.Select("DOCID='/tmp/9475002.pdf'")(0)("PROFILEID") = "PF0144"
-            p.copyProfiledata("/tmp/9475001.pdf", "/tmp/9475002.pdf")
-            Assert.Empty(b.Texts)
-            Assert.Equal("PF0002", details.Select("DOCID='/tmp/9475002.pdf'")(0)("PROFILEID"))
-        End Using
     End Sub
 
     ' The import dialog (009) shows a document's kept indexes again when it is clicked, also while no profile is picked.
